@@ -76,7 +76,7 @@ namespace __n9571a7e38acef1757c493517
         {
             foreach (ColumnDefinition own in this)
             {
-                if (string.Equals(own.d6vDpZ(), column.d6vDpZ(), System.StringComparison.Ordinal)) return own;
+                if (string.Equals(own.GetInternalName(), column.GetInternalName(), System.StringComparison.Ordinal)) return own;
             }
             return column;
         }
@@ -86,7 +86,7 @@ namespace __n9571a7e38acef1757c493517
         {
             foreach (ColumnDefinition column in this)
             {
-                if (string.Equals(column.d6vDpZ(), name, System.StringComparison.Ordinal)) return column;
+                if (string.Equals(column.GetInternalName(), name, System.StringComparison.Ordinal)) return column;
             }
             foreach (ColumnDefinition column in this)
             {

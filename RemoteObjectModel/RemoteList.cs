@@ -133,7 +133,7 @@ namespace __n9571a7e38acef1757c493517
         {
             foreach (__nd840af5e531319a76129f339 field in _fields)
             {
-                if (string.Equals(field.d6vDpZ(), name, StringComparison.Ordinal))
+                if (string.Equals(field.GetInternalName(), name, StringComparison.Ordinal))
                 {
                     return field;
                 }
@@ -184,12 +184,6 @@ namespace __n9571a7e38acef1757c493517
         public string ytPx1Z()
         {
             return _field.DisplayName;
-        }
-
-        /// <summary>Internal name.</summary>
-        public string d6vDpZ()
-        {
-            return _field.InternalName;
         }
 
         /// <summary>Name used in log entries.</summary>

@@ -598,7 +598,7 @@ namespace DocumentImport
 			{
 				// Invariant culture and case-insensitive, so a title differing only in case still
 				// matches.
-				return string.Equals(field.V5SPPZ, mapping.d6vDpZ(), StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(field.V5SPPZ, mapping.GetInternalName(), StringComparison.InvariantCultureIgnoreCase);
 			}
 		}
 		
@@ -610,7 +610,7 @@ namespace DocumentImport
 			
 			public bool MatchesFirstValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
 			{
-				return string.Equals(columnMapping.d6vDpZ(), name, StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
 			public bool MatchesSecondValue(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
@@ -620,7 +620,7 @@ namespace DocumentImport
 			
 			public bool MatchesThirdValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
 			{
-				return string.Equals(columnMapping.d6vDpZ(), name, StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
 		}
 		

@@ -38,23 +38,23 @@ namespace ListExport
 						foreach (object obj in ((System.Collections.CollectionBase)this.drDtpZ.__nec6e1c77fb34b500939e1aa0()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
-							if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.d6vDpZ()))
+							if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.GetInternalName()))
 							{
 								if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.Ү())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(DateTime)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(DateTime)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ҳ())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ReadText0382())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
 								else
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(string)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(string)));
 								}
 							}
 						}
@@ -143,7 +143,7 @@ namespace ListExport
 									{
 										subRules = rule.SubRules;
 										subRules.DisplayName = column.ytPx1Z();
-										subRules.InternalName = column.d6vDpZ();
+										subRules.InternalName = column.GetInternalName();
 										string relation = subRules.Relation;
 										string originalRule = rule.InternalRule;
 										// Parentheses are stripped from the front of the stored
@@ -452,7 +452,7 @@ namespace ListExport
 									{
 										subRules = rule.SubRules;
 										subRules.DisplayName = column.ytPx1Z();
-										subRules.InternalName = column.d6vDpZ();
+										subRules.InternalName = column.GetInternalName();
 										string relation = subRules.Relation;
 										string originalRule = rule.InternalRule;
 										rule.InternalRule = rule.InternalRule.TrimStart(trimChars);

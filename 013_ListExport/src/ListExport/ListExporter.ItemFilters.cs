@@ -528,7 +528,7 @@ namespace ListExport
                     {
                         // A rule whose field is found in filterProperties is replaced by that
                         // field's value; otherwise the parsed literal value is used.
-                        filterQuery = filterQuery.Replace(ruleBinding.DisplayRule, subRulesCollection.FirstOrDefault().d6vDpZ());
+                        filterQuery = filterQuery.Replace(ruleBinding.DisplayRule, subRulesCollection.FirstOrDefault().GetInternalName());
                     }
                     else
                     {

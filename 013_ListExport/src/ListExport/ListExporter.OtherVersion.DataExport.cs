@@ -46,7 +46,7 @@ namespace ListExport
                     // ColumnEntry is assigned by value from the table, so every change must be
                     // stored back with settingsTable[internalFieldName] before the next field.
                     fieldSetting = default(ColumnEntry);
-                    internalFieldName = field.d6vDpZ();
+                    internalFieldName = field.GetInternalName();
                     if (!(settingsTable[internalFieldName] is ColumnEntry))
                     {
                         continue;
@@ -727,9 +727,9 @@ namespace ListExport
                                     // Every mapped field writes exactly one cell, even if empty,
                                     // so columns stay aligned with the header. WriteCellValue
                                     // writes an empty cell when it fails.
-                                    if (settingsTable.ContainsKey(field.d6vDpZ()))
+                                    if (settingsTable.ContainsKey(field.GetInternalName()))
                                     {
-                                        ColumnEntry fieldSetting = (ColumnEntry)settingsTable[field.d6vDpZ()];
+                                        ColumnEntry fieldSetting = (ColumnEntry)settingsTable[field.GetInternalName()];
 
                                         if (fieldSetting.pu != null)
                                         {

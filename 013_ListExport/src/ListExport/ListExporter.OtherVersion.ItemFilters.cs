@@ -536,13 +536,13 @@ namespace ListExport
                     {
                         // When the mapped name equals ajr, ignoring case, the ajh token is
                         // replaced instead of the query name.
-                        if (string.Equals(provPropQuery.FirstOrDefault().d6vDpZ(), a.ExportStrings.ajr(), StringComparison.InvariantCultureIgnoreCase))
+                        if (string.Equals(provPropQuery.FirstOrDefault().GetInternalName(), a.ExportStrings.ajr(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            ListUrl = ListUrl.Replace(a.ExportStrings.ajh(), provPropQuery.FirstOrDefault().d6vDpZ());
+                            ListUrl = ListUrl.Replace(a.ExportStrings.ajh(), provPropQuery.FirstOrDefault().GetInternalName());
                         }
                         else
                         {
-                            ListUrl = ListUrl.Replace(queryName, provPropQuery.FirstOrDefault().d6vDpZ());
+                            ListUrl = ListUrl.Replace(queryName, provPropQuery.FirstOrDefault().GetInternalName());
                         }
                     }
                     else

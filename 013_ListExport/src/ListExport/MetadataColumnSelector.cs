@@ -31,7 +31,7 @@ namespace ListExport
 
         /// <summary>
         /// Takes every given column. The list receives each column mapped through the context,
-        /// while the lookup keeps the unmapped column keyed by d6vDpZ(). A column that throws is
+        /// while the lookup keeps the unmapped column keyed by GetInternalName(). A column that throws is
         /// logged and skipped. A later duplicate key overwrites the earlier one in the lookup.
         /// </summary>
         public MetadataColumnSelector(__n9571a7e38acef1757c493517.ExportContext context, System.Collections.ObjectModel.ReadOnlyCollection<__n9571a7e38acef1757c493517.ColumnDefinition> columns)
@@ -48,7 +48,7 @@ namespace ListExport
                     try
                     {
                         uu.Add(fo4tZ.__nec6e1c77fb34b500939e1aa0().FohdxZ(column));
-                        ut[column.d6vDpZ()] = column;
+                        ut[column.GetInternalName()] = column;
                     }
                     catch (Exception ex)
                     {
@@ -98,7 +98,7 @@ namespace ListExport
                                     try
                                     {
                                         uu.Add(column);
-                                        ut[column.d6vDpZ()] = column;
+                                        ut[column.GetInternalName()] = column;
                                     }
                                     catch (Exception ex)
                                     {
@@ -126,7 +126,7 @@ namespace ListExport
                                         if (!column.__n0d854899206c6f0fc274e1f1() && (column.__nb0abfb095c5eae6afe17cf63() == StringTable.С() || !column.__n9b0c9453e3f0e04cee73e708()))
                                         {
                                             uu.Add(column);
-                                            ut[column.d6vDpZ()] = column;
+                                            ut[column.GetInternalName()] = column;
                                         }
                                     }
                                     catch (Exception ex)
@@ -144,7 +144,7 @@ namespace ListExport
                                     if (defaultColumn != null && !uu.Contains(defaultColumn))
                                     {
                                         uu.Add(defaultColumn);
-                                        ut.Add(defaultColumn.d6vDpZ(), defaultColumn);
+                                        ut.Add(defaultColumn.GetInternalName(), defaultColumn);
                                     }
                                 }
                                 catch (Exception ex)

@@ -451,14 +451,14 @@ namespace ExportTasks
 		void AddColumnVersions(Pelvera.SharePoint.Core.ListManagement.Lists lists, XmlNode versionNodes, string listUrl, ExportBatch batch, FieldKey column)
 		{
 			// The date column is already added by AddDateFieldAsync and is skipped here.
-			if (column.d6vDpZ() == StringTable.ReadText003())
+			if (column.GetInternalName() == StringTable.ReadText003())
 			{
 				return;
 			}
 
 			try
 			{
-				string fieldAttribute = column.d6vDpZ();
+				string fieldAttribute = column.GetInternalName();
 				if (fieldAttribute == StringTable.ReadText004())
 				{
 					fieldAttribute = StringTable.ReadText005();
@@ -602,7 +602,7 @@ namespace ExportTasks
 			{
 				var record = new ExportedFileInfo();
 
-				record.ServerUrl = fieldKey.d6vDpZ();
+				record.ServerUrl = fieldKey.GetInternalName();
 
 				if (versionElement.Attributes[StringTable.ReadText003()] != null)
 				{
@@ -757,8 +757,8 @@ namespace ExportTasks
 							result = valueText;
 						}
 					}
-					else if (string.Equals(field.d6vDpZ(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase)
-						|| string.Equals(field.d6vDpZ(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
+					else if (string.Equals(field.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase)
+						|| string.Equals(field.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
 						|| field.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime)
 					{
 						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
@@ -1017,19 +1017,19 @@ namespace ExportTasks
 						{
 							// The permission column is held back from formatting and written after
 							// the loop, together with the value looked up from the content items.
-							if (string.Equals(StringTable.ReadText299(), fieldEntry.Key.d6vDpZ(), StringComparison.InvariantCultureIgnoreCase))
+							if (string.Equals(StringTable.ReadText299(), fieldEntry.Key.GetInternalName(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								permissionName = fieldEntry.Value.ValueText;
 								continue;
 							}
 
 							var formattedValue = FormatFieldValue(fieldEntry.Key, fieldEntry.Value);
-							fields.Add(fieldEntry.Key.d6vDpZ(), formattedValue);
+							fields.Add(fieldEntry.Key.GetInternalName(), formattedValue);
 						}
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.xmaZdZ().BYp5WZ(), fieldEntry.Key.d6vDpZ(), session.__n75d6f53eed260574c386292f(),
+						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.xmaZdZ().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
 							ex.Message);
 					}
 				}

@@ -63,12 +63,12 @@ namespace ExportTasks
 							// A field is kept if it is a selected name and passes the visibility
 							// check, or if its internal name equals ReadText299.
 							foreach (ExportApi.ExportContext2 item6 in from x in list
-							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.ytPx1Z()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.d6vDpZ() == StringTable.ReadText299()
+							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.ytPx1Z()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
 								if (item6 is null)
 								{
-									yd.csc.Rows.Add(text3, item6.d6vDpZ(), StringTable.ReadText289(), false);
+									yd.csc.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
 								}
 								else
 								{
@@ -80,7 +80,7 @@ namespace ExportTasks
 							// The visibility filter is applied, but the field matching ReadText299
 							// is always kept.
 							foreach (ExportApi.ExportContext2 item7 in from x in list
-							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.d6vDpZ() == StringTable.ReadText299()
+							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
 								yd.csc.Rows.Add(text3, item7.ytPx1Z(), item7.__n78998f793778bde12540f073(), true);
@@ -93,7 +93,7 @@ namespace ExportTasks
 								{
 									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
 								}
-								else if (string.Equals(item8.d6vDpZ(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
+								else if (string.Equals(item8.GetInternalName(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
 								{
 									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
 								}

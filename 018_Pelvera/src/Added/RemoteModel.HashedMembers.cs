@@ -2,7 +2,7 @@
 // 032's SPList/SPField; 032's SPContentType, SPFolder, SPFile, SPListItem, SPWeb, SPVersion) under the hashed names the
 // content-type update partial (TaskRunnerCore.ContentTypeAndApproval) reads them by: missing from the first commit. Each is named for
 // what its callers do with it and hands on to the 032 member that does it (RemoteObjectModel already gives the same
-// hashed names to its field's names, e.g. d6vDpZ, and to the list's URL, __na125081a0ea7a5c88b26f709). Also the field's
+// hashed names to its field's names, e.g. GetInternalName, and to the list's URL, __na125081a0ea7a5c88b26f709). Also the field's
 // key, log name and destination type as TaskRunnerCore.Export and .MetadataRuleRows read them, and its value forms for .CreateSiteAndFolders and .SpecificValues.
 using System;
 using System.Collections.Generic;

@@ -590,7 +590,7 @@ namespace Encryption
 
 							foreach (ColumnDefinition cd in viewDetail.P4eYRZ())
 							{
-								fieldsList.Add(cd.d6vDpZ());
+								fieldsList.Add(cd.GetInternalName());
 							}
 						}
 
@@ -675,7 +675,7 @@ namespace Encryption
 
 							foreach (ColumnDefinition cd in viewDetail.P4eYRZ())
 							{
-								fieldsList.Add(cd.d6vDpZ());
+								fieldsList.Add(cd.GetInternalName());
 							}
 						}
 

@@ -292,7 +292,7 @@ namespace ListUpdaterEngine
 						// set, has no default, is not already mapped in gs.bbn and its value on
 						// the item is empty. Each missing attribute sets hh, which makes mt reject
 						// the item.
-						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.rtMrnZ() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
+						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.GetInternalName()) && value.rtMrnZ() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
 						{
 							hh = true;
 							if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(b.y.aay()))
@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
 						result += b.y.aga();
 					}
 					text = b.y.agb() + by;
-					e.__n1c6492379ec0332392778fe9(h.d6vDpZ(), text);
+					e.__n1c6492379ec0332392778fe9(h.GetInternalName(), text);
 				}
 				else
 				{
@@ -516,15 +516,15 @@ namespace ListUpdaterEngine
 						// For the listed types the date kind is marked Local before conversion.
 						if (arg == b.y.agc() || arg == b.y.agd() || arg == b.y.age())
 						{
-							e.__na8e3d726f580eb7071e9ef5a(h.d6vDpZ(), DateTimeKind.Local);
+							e.__na8e3d726f580eb7071e9ef5a(h.GetInternalName(), DateTimeKind.Local);
 						}
 						else if (arg == b.y.agf())
 						{
-							e.N3MyoZ(h.d6vDpZ());
+							e.N3MyoZ(h.GetInternalName());
 						}
 					}
 					result = h.BAdatZ(@as, ref by, ref text, false);
-					e.__n0dbb4f2970696647f5a04bd4(h.d6vDpZ(), by);
+					e.__n0dbb4f2970696647f5a04bd4(h.GetInternalName(), by);
 				}
 			}
 			catch (Exception ex)

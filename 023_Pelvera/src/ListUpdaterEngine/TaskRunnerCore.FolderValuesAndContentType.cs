@@ -51,16 +51,16 @@ namespace ListUpdaterEngine
 						// to from being validated twice.
 						field = gs.lzLcFZ[column];
 						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Ц(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Г(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.к(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| processedFields.Contains(field) || mn(item, field) || (ZLQ3L == b.y.aec()
 								&& !gp.Contains(column.ColumnName)))
 						{
@@ -140,16 +140,16 @@ namespace ListUpdaterEngine
 						// Same skip rules as tgfWZ, except that a column must always be listed in
 						// HCi25 to be processed here.
 						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Ц(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Г(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.к(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| processedFields.Contains(field) || mn(item, field)
 							|| (!HCi25.Contains(column.ColumnName)))
 						{
@@ -335,11 +335,11 @@ namespace ListUpdaterEngine
 							{
 								gs.bbi.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.d6vDpZ(), fieldValue);
+								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.GetInternalName(), fieldValue);
 
 								gs.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.d6vDpZ(), fieldValue);
+								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.GetInternalName(), fieldValue);
 								break;
 							}
 							else
@@ -430,7 +430,7 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					isContentTypeField = gu.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ());
+					isContentTypeField = gu.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName());
 				}
 
 				// For these two field types, the values are split as multi-values and merged into

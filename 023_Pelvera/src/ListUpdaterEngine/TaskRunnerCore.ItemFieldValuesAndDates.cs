@@ -54,16 +54,16 @@ namespace ListUpdaterEngine
                         // Fields matched here are never written from mapped columns. Among them
                         // are the ones named by acb and Р, which UpdateSystemDates sets itself, so
                         // a column mapped to them has no effect here.
-                        if (string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 
-                            || string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0))
+                        if (string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 
+                            || string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.Ц(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.Г(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.к(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0))
                         {
                             continue;
                         }
@@ -169,16 +169,16 @@ namespace ListUpdaterEngine
                         {
                             continue;
                         }
-                        if (string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 
-                            || string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0) 
-                            || string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0))
+                        if (string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 
+                            || string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.Ц(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.Г(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.к(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
+                            || string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0))
                         {
                             continue;
                         }

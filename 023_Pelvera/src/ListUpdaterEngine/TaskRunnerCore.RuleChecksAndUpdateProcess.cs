@@ -729,7 +729,7 @@ namespace ListUpdaterEngine
                                             // In this case the reference option is switched off on
                                             // the shared settings object gn, so every later row in
                                             // the batch runs without it.
-                                            if (RkN6QZ != null && RkN6QZ.d6vDpZ() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
+                                            if (RkN6QZ != null && RkN6QZ.GetInternalName() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
                                             {
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arj());
                                                 gn.Metadata.ReferenceOption = false;
@@ -748,7 +748,7 @@ namespace ListUpdaterEngine
                                     // rows compare against its real name and not the spelling from
                                     // the file.
                                     gw = RkN6QZ.ytPx1Z();
-                                    gy = RkN6QZ.d6vDpZ();
+                                    gy = RkN6QZ.GetInternalName();
                                     if (RkN6QZ.__ncf41e033f3c781e2bc94b62d())
                                     {
                                         RkN6QZ.__n35d335074b2cd36341ea26db(ft);

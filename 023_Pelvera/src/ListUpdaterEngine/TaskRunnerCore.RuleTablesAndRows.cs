@@ -232,16 +232,16 @@ namespace ListUpdaterEngine
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (code.q4CKF() && code.d6vDpZ() != b.y.Г())
+                        if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                         {
                             if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
                             {
                                 #region  Date
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!XDP31.Columns.Contains(code.GetInternalName() + b.y.ask()))
                                 {
                                     XDP31.Columns.Add(new DataColumn
-                                                   (code.d6vDpZ() + b.y.ask(),
+                                                   (code.GetInternalName() + b.y.ask(),
                                                     typeof(DateTime)));
                                 }
 
@@ -251,12 +251,12 @@ namespace ListUpdaterEngine
                             {
                                 #region Number
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!XDP31.Columns.Contains(code.GetInternalName() + b.y.ask()))
                                 {
                                     // Columns of type asl are stored as double, so kq and pjszUZ
                                     // keep the fractional part of source values.
                                     XDP31.Columns.Add(new DataColumn
-                                                   (code.d6vDpZ() + b.y.ask(),
+                                                   (code.GetInternalName() + b.y.ask(),
                                                     typeof(double)));
                                 }
 
@@ -266,10 +266,10 @@ namespace ListUpdaterEngine
                             {
                                 #region Decimal
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!XDP31.Columns.Contains(code.GetInternalName() + b.y.ask()))
                                 {
                                     XDP31.Columns.Add(new DataColumn
-                                                   (code.d6vDpZ() + b.y.ask(),
+                                                   (code.GetInternalName() + b.y.ask(),
                                                     typeof(double)));
                                 }
 
@@ -279,10 +279,10 @@ namespace ListUpdaterEngine
                             {
                                 #region All
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!XDP31.Columns.Contains(code.GetInternalName() + b.y.ask()))
                                 {
                                     XDP31.Columns.Add(new DataColumn
-                                                   (code.d6vDpZ() + b.y.ask(),
+                                                   (code.GetInternalName() + b.y.ask(),
                                                     typeof(String)));
                                 }
 
@@ -337,7 +337,7 @@ namespace ListUpdaterEngine
                                         // its names also changes the rule's stored sub-rule.
                                         sr_temp = rule.SubRules;
                                         sr_temp.DisplayName = code.ytPx1Z() + b.y.atp();
-                                        sr_temp.InternalName = code.d6vDpZ() + b.y.ask();
+                                        sr_temp.InternalName = code.GetInternalName() + b.y.ask();
                                         #region
 
                                         if (sr_temp.Operator == b.y.ajb() || sr_temp.Operator == b.y.ajc())
@@ -751,7 +751,7 @@ namespace ListUpdaterEngine
                         #region
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
                         {
-                            if (code.q4CKF() && code.d6vDpZ() != b.y.Г())
+                            if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                             {
                                 if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
                                 {
@@ -759,54 +759,54 @@ namespace ListUpdaterEngine
                                     // Unparseable or empty dates are stored as DateTime.MinValue,
                                     // not DBNull. A filter comparing dates therefore still sees a
                                     // value.
-                                    if (DateTime.TryParse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
+                                    if (DateTime.TryParse(sqlColumn.TqrxlZ()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                     {
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
                                     }
                                     else
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = DateTime.MinValue;
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                     #endregion
                                 }
                                 else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
                                 {
                                     #region
-                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.GetInternalName()].ToString()))
                                     {
                                         // double.Parse uses the current culture. Text that is not
                                         // numeric throws, and the rest of the row is skipped.
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString());
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.TqrxlZ()[code.GetInternalName()].ToString());
                                     }
                                     else
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0;
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
                                     #endregion
                                 }
                                 else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
                                 {
                                     #region
-                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.GetInternalName()].ToString()))
                                     {
                                         // Empty values become 0.0, so an empty field and a real
                                         // zero look the same to the filter.
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString());
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(sqlColumn.TqrxlZ()[code.GetInternalName()].ToString());
                                     }
                                     else
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0.0;
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
                                     #endregion
                                 }
                                 else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
                                 {
                                     #region
-                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.GetInternalName()].ToString()))
                                     {
                                         // Only an exact match with aiv is mapped to arw. Any other
                                         // non-empty text becomes anu, and empty text stays empty.
-                                        if (sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString() == b.y.aiv())
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.arw();
+                                        if (sqlColumn.TqrxlZ()[code.GetInternalName()].ToString() == b.y.aiv())
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.arw();
                                         else
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.anu();
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.anu();
                                     }
                                     else
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = "";
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = "";
                                     #endregion Boolean
                                 }
                                 else
@@ -814,7 +814,7 @@ namespace ListUpdaterEngine
                                     #region
                                     // All other types are copied as text. A missing column name in
                                     // the source record throws, and the catch below logs it.
-                                    qFzLeZ[code.d6vDpZ() + b.y.ask()] = sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString();
+                                    qFzLeZ[code.GetInternalName() + b.y.ask()] = sqlColumn.TqrxlZ()[code.GetInternalName()].ToString();
                                     #endregion All
                                 }
                             }
@@ -856,61 +856,61 @@ namespace ListUpdaterEngine
                             #region
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (code.q4CKF() && code.d6vDpZ() != b.y.Г())
+                                if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                                 {
                                     if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
                                     {
                                         #region
-                                        if (DateTime.TryParse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
+                                        if (DateTime.TryParse(liveRow.TqrxlZ()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                         {
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
                                         }
                                         else
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = DateTime.MinValue;
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                         #endregion
                                     }
                                     else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
                                     {
                                         #region
-                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.GetInternalName()].ToString()))
                                         {
                                             // Same conversion rule as in kq: parsing in the
                                             // current culture.
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString());
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.TqrxlZ()[code.GetInternalName()].ToString());
                                         }
                                         else
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0;
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
                                         #endregion
                                     }
                                     else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
                                     {
                                         #region
-                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.GetInternalName()].ToString()))
                                         {
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString());
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = double.Parse(liveRow.TqrxlZ()[code.GetInternalName()].ToString());
                                         }
                                         else
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0.0;
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
                                         #endregion
                                     }
                                     else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
                                     {
                                         #region
-                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.GetInternalName()].ToString()))
                                         {
-                                            if (liveRow.TqrxlZ()[code.d6vDpZ()].ToString() == b.y.aiv())
-                                                qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.arw();
+                                            if (liveRow.TqrxlZ()[code.GetInternalName()].ToString() == b.y.aiv())
+                                                qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.arw();
                                             else
-                                                qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.anu();
+                                                qFzLeZ[code.GetInternalName() + b.y.ask()] = b.y.anu();
                                         }
                                         else
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = "";
+                                            qFzLeZ[code.GetInternalName() + b.y.ask()] = "";
                                         #endregion Boolean
                                     }
                                     else
                                     {
                                         #region
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = liveRow.TqrxlZ()[code.d6vDpZ()].ToString();
+                                        qFzLeZ[code.GetInternalName() + b.y.ask()] = liveRow.TqrxlZ()[code.GetInternalName()].ToString();
                                         #endregion All
                                     }
                                 }

@@ -23,7 +23,7 @@ namespace ListUpdaterEngine
 
 		private string BuildWhereClause(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, ref a.qrUBcZ condition, ref a.c combined)
 		{
-			string fieldName = field.d6vDpZ();
+			string fieldName = field.GetInternalName();
 			// BuildWhereClause keeps a running filter across calls through its ref parameters: the
 			// first call creates a single condition, the next wraps it into a combined one, and
 			// later calls extend the combined one. Any exception yields an empty clause, so
@@ -776,7 +776,7 @@ namespace ListUpdaterEngine
 				{
 					foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in this.gp.__nec6e1c77fb34b500939e1aa0())
 					{
-						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) && field.rtMrnZ() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.d6vDpZ()))
+						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.rtMrnZ() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{
 							this.dd = true;
 							if (this.LzuhVZ != string.Empty && !this.LzuhVZ.EndsWith(a.y.ε()))

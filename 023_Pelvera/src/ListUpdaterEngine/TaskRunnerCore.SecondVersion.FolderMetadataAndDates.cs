@@ -334,12 +334,12 @@ namespace ListUpdaterEngine
                         // gq.ayi.
                         if (((((mappedColumn != null) 
                                         && (mappedColumn.q4CKF() == true)) 
-                                        && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.d6vDpZ()) == true) 
+                                        && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.GetInternalName()) == true) 
                                         && (string.Equals(mappedColumn.rtMrnZ(), string.Empty, StringComparison.Ordinal) == true)))) 
                                         && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
                         {
                             if (((e != null) 
-                                        && (this.IsFieldValueEmpty(e, mappedColumn.d6vDpZ()) == true)))
+                                        && (this.IsFieldValueEmpty(e, mappedColumn.GetInternalName()) == true)))
                             {
                                 this.dd = true;
                                 if (((this.LzuhVZ != string.Empty) 
@@ -592,7 +592,7 @@ namespace ListUpdaterEngine
                                 result = (result + a.y.aky());
                             }
                             columnTypeText = (a.y.akz() + importedColumnType);
-                            e.__n1c6492379ec0332392778fe9(column.d6vDpZ(), columnTypeText);
+                            e.__n1c6492379ec0332392778fe9(column.GetInternalName(), columnTypeText);
                         }
                         else
                         {
@@ -605,11 +605,11 @@ namespace ListUpdaterEngine
                                             || ((columnType == a.y.ala()) 
                                             || (columnType == a.y.alb()))))
                                 {
-                                    e.__na8e3d726f580eb7071e9ef5a(column.d6vDpZ(), System.DateTimeKind.Local);
+                                    e.__na8e3d726f580eb7071e9ef5a(column.GetInternalName(), System.DateTimeKind.Local);
                                 }
                             }
                             result = column.BAdatZ(value, ref importedColumnType, ref columnTypeText, false);
-                            e.__n0dbb4f2970696647f5a04bd4(column.d6vDpZ(), importedColumnType);
+                            e.__n0dbb4f2970696647f5a04bd4(column.GetInternalName(), importedColumnType);
                         }
                     }
                 }

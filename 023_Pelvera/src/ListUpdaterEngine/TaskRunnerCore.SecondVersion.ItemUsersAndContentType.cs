@@ -605,9 +605,9 @@ namespace ListUpdaterEngine
                                     gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     // Folders write secondValue from each BAdatZ split, while
                                     // files write firstValue.
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.d6vDpZ(), secondValue);
+                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), secondValue);
                                     gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.d6vDpZ(), secondValue);
+                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), secondValue);
                                     break;
                                 }
                                 else
@@ -628,9 +628,9 @@ namespace ListUpdaterEngine
                                 if (!this.gs.xRXJGZ.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.d6vDpZ(), firstValue);
+                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), firstValue);
                                     gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.d6vDpZ(), firstValue);
+                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), firstValue);
                                     break;
                                 }
                                 else

@@ -50,16 +50,16 @@ namespace ListUpdaterEngine
                         field = gq.lzLcFZ[column];
                         if (field == null ||
                             string.Compare(a.y.aek(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Σ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ahl(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ua(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Ί(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Ώ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Ї(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Υ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ajb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ade(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Λ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ahl(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ua(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Ί(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Ώ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Ї(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Υ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ajb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ade(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Λ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || ij(item, field) || (ZLQ3L == a.y.um() && !gn.Contains(column.ColumnName))) continue;
                         // Recording the field first means that two columns mapped to the same
                         // field write it only once, and the first column wins.
@@ -155,16 +155,16 @@ namespace ListUpdaterEngine
                         // HCi25 in every mode.
                         if (field == null ||
                             string.Compare(a.y.aek(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Σ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ahl(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ua(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Ί(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Ώ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Ї(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Υ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ajb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.ade(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(a.y.Λ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ahl(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ua(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Ί(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Ώ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Ї(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Υ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ajb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.ade(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.Λ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || ij(item, field) || !HCi25.Contains(column.ColumnName)) continue;
                         processedFields.Add(field);
                         sourceValue = string.Empty;

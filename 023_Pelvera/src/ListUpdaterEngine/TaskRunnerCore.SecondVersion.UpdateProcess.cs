@@ -503,7 +503,7 @@ namespace ListUpdaterEngine
                                                     // "reference column", reference matching is turned
                                                     // off for the rest of the run instead of looking the
                                                     // column up.
-                                                    if ((RkN6QZ != null && RkN6QZ.d6vDpZ() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
+                                                    if ((RkN6QZ != null && RkN6QZ.GetInternalName() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
                                                     {
                                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                                         a.y.xz(), 
@@ -526,7 +526,7 @@ namespace ListUpdaterEngine
                                         if ((RkN6QZ != null))
                                         {
                                             gu = RkN6QZ.ytPx1Z();
-                                            gw = RkN6QZ.d6vDpZ();
+                                            gw = RkN6QZ.GetInternalName();
                                             if ((RkN6QZ.__ncf41e033f3c781e2bc94b62d()))
                                             {
                                                 RkN6QZ.__n35d335074b2cd36341ea26db(cn);

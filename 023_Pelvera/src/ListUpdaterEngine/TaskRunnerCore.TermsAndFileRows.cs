@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
 							{
 								// new Guid throws FormatException if termGuid is not in GUID form.
 								// That message is then rethrown below as an ApplicationException.
-								termDetails = gt.rjzlR(spWeb.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), spWeb.d6vDpZ(), new Guid(termGuid), remainingPath);
+								termDetails = gt.rjzlR(spWeb.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
 							}
 						}
 					}
@@ -274,7 +274,7 @@ namespace ListUpdaterEngine
 		private string
 			mb(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
 		{
-			string webUrl = spWeb.d6vDpZ();
+			string webUrl = spWeb.GetInternalName();
 			string value = termValue;
 			string managedMetadataId = spWeb.__nb0abfb095c5eae6afe17cf63();
 			string direction = b.y.ajh();

@@ -506,11 +506,11 @@ namespace ListUpdaterEngine
                     // value, is not already mapped in fp.awf, and is empty on the item. All of
                     // these conditions must hold.
                     if (field != null && field.q4CKF() &&
-                        fw.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) &&
+                        fw.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) &&
                         field.rtMrnZ() == string.Empty &&
                         !fp.awf.ContainsValue(field) &&
                         item != null &&
-                        IsFieldValueEmpty(item, field.d6vDpZ()))
+                        IsFieldValueEmpty(item, field.GetInternalName()))
                     {
                         ea = true;
                         if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(u.acn()))

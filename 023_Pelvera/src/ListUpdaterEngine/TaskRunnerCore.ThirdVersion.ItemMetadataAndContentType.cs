@@ -406,15 +406,15 @@ namespace ListUpdaterEngine {
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
                                     || ((this.ZLQ3L == u.ua()) 
@@ -608,15 +608,15 @@ namespace ListUpdaterEngine {
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
                                     || ((this.ZLQ3L == u.ua()) 
@@ -697,15 +697,15 @@ namespace ListUpdaterEngine {
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
                                     || (this.HCi25.Contains(column.ColumnName) == false))
@@ -944,9 +944,9 @@ namespace ListUpdaterEngine {
                             if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
                                 this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
+                                document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
                                 this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aiq(), contentTypeName);
@@ -992,9 +992,9 @@ namespace ListUpdaterEngine {
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
                                     this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1012,9 +1012,9 @@ namespace ListUpdaterEngine {
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
                                     this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);
@@ -1058,9 +1058,9 @@ namespace ListUpdaterEngine {
                             if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
                                 this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
+                                item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
                                 this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aik(), contentTypeName);

@@ -55,15 +55,15 @@ namespace ListUpdaterEngine
                         if(field == null ||
                             string.Compare(u.vp(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(u.vo(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ahd(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.Ϊ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.έ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ΰ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.xn(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.τ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ais(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.agg(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.μ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.ahd(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.Ϊ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.έ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ΰ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.xn(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.τ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ais(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.agg(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.μ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || 
                             jl(target, field) ||
                             (ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))) continue;
@@ -152,15 +152,15 @@ namespace ListUpdaterEngine
                         if(field == null ||
                             string.Compare(u.vp(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(u.vo(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ahd(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.Ϊ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.έ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ΰ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.xn(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.τ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ais(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.agg(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.μ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.ahd(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.Ϊ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.έ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ΰ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.xn(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.τ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ais(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.agg(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.μ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || 
                             jl(target, field) ||
                             (!HCi25.Contains(column.ColumnName))) continue;

@@ -48,7 +48,7 @@ namespace ListUpdaterEngine
                                 if (f.q4CKF())
                                 {
                                     // Fields whose name equals u.xn() are never copied.
-                                    if (f.d6vDpZ() != u.xn())
+                                    if (f.GetInternalName() != u.xn())
                                     {
                                         if (f.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                         {
@@ -58,74 +58,74 @@ namespace ListUpdaterEngine
                                             // example, 2020-03-01T00:30:00Z with a value of 60
                                             // gives 2020-02-29 23:30, which is stored as the date
                                             // 29 Feb.
-                                            if (DateTime.TryParse(e.TqrxlZ()[f.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
+                                            if (DateTime.TryParse(e.TqrxlZ()[f.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                                             out tempDate))
                                             {
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
                                             }
                                             else
                                             {
                                                 // An unparseable or empty date is stored as
                                                 // DateTime.MinValue, so a rule compares against the
                                                 // minimum date rather than failing.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = DateTime.MinValue;
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = DateTime.MinValue;
                                             }
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                         {
-                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.GetInternalName()].ToString()))
                                             {
                                                 // The text is parsed as a double in the current
                                                 // culture, so a fractional part is kept.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString());
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.TqrxlZ()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
                                                 // An empty number is stored as 0, so a rule cannot
                                                 // tell an empty value from a real zero.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = 0;
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0;
                                             }
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                         {
-                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.GetInternalName()].ToString()))
                                             {
                                                 // This is parsed with the current culture, so the
                                                 // decimal separator of the machine applies.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString());
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.TqrxlZ()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = 0d;
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0d;
                                             }
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xt())
                                         {
-                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.GetInternalName()].ToString()))
                                             {
                                                 // The text is compared exactly, case included, with
                                                 // u.vr(). Anything else, except empty, maps to
                                                 // u.xv().
-                                                if (e.TqrxlZ()[f.d6vDpZ()].ToString() == u.vr())
+                                                if (e.TqrxlZ()[f.GetInternalName()].ToString() == u.vr())
                                                 {
-                                                    qFzLeZ[f.d6vDpZ() + u.xp()] = u.xu();
+                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xu();
                                                 }
                                                 else
                                                 {
-                                                    qFzLeZ[f.d6vDpZ() + u.xp()] = u.xv();
+                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xv();
                                                 }
                                             }
                                             else
                                             {
                                                 // An empty value becomes an empty string here, not a
                                                 // false value.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = "";
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = "";
                                             }
                                         }
                                         else
                                         {
                                             // Other field types are copied as their text.
-                                            qFzLeZ[f.d6vDpZ() + u.xp()] = e.TqrxlZ()[f.d6vDpZ()].ToString();
+                                            qFzLeZ[f.GetInternalName() + u.xp()] = e.TqrxlZ()[f.GetInternalName()].ToString();
                                         }
                                     }
                                 }

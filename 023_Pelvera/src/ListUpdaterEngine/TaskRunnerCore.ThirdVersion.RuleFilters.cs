@@ -201,18 +201,18 @@ namespace ListUpdaterEngine
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (field.q4CKF() && field.d6vDpZ() != u.xn() && !this.XDP31.Columns.Contains(field.d6vDpZ() + u.xp()))
+                        if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.XDP31.Columns.Contains(field.GetInternalName() + u.xp()))
                         {
                             // The column type follows the field type: DateTime, Number (double),
                             // Currency (double), and string for all other types.
                             if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(DateTime)));
+                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(DateTime)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
+                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
+                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
                             else
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(string)));
+                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(string)));
                         }
                     }
                 }
@@ -254,7 +254,7 @@ namespace ListUpdaterEngine
                                         // expression points at the columns that
                                         // AddCustomFieldColumns created.
                                         subRules.DisplayName = field.ytPx1Z() + u.zf();
-                                        subRules.InternalName = field.d6vDpZ() + u.xp();
+                                        subRules.InternalName = field.GetInternalName() + u.xp();
                                         if (subRules.Operator == u.zg() || subRules.Operator == u.axs())
                                         {
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + rule.SubRules.InternalName + u.zi() + rule.SubRules.Operator;
@@ -687,57 +687,57 @@ namespace ListUpdaterEngine
 
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
                         {
-                            if (field.q4CKF() && field.d6vDpZ() != u.xn())
+                            if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
                                 if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                 {
-                                    if (DateTime.TryParse(item.TqrxlZ()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
+                                    if (DateTime.TryParse(item.TqrxlZ()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         // The date is parsed as UTC and moved back by the same
                                         // minute offset as the file dates, then kept as date only.
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {
                                         // A date that does not parse is stored as
                                         // DateTime.MinValue and not left empty.
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = DateTime.MinValue;
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                 {
                                     // The value is parsed as double, so a fractional part is
                                     // kept. An empty value stores 0.
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.GetInternalName()].ToString()))
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.TqrxlZ()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                 {
                                     // double.Parse uses the current culture. An empty value stores
                                     // 0.0.
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.GetInternalName()].ToString()))
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.TqrxlZ()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0.0;
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
                                 {
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.GetInternalName()].ToString()))
                                     {
                                         // Only an exact match with u.vr() maps to u.xu(). Every
                                         // other non-empty value maps to u.xv().
-                                        if (item.TqrxlZ()[field.d6vDpZ()].ToString() == u.vr())
-                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xu();
+                                        if (item.TqrxlZ()[field.GetInternalName()].ToString() == u.vr())
+                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xu();
                                         else
-                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xv();
+                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xv();
                                     }
                                     else
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = "";
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.TqrxlZ()[field.d6vDpZ()].ToString();
+                                    this.qFzLeZ[field.GetInternalName() + u.xp()] = item.TqrxlZ()[field.GetInternalName()].ToString();
                             }
                         }
                     }
@@ -770,49 +770,49 @@ namespace ListUpdaterEngine
 
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
                         {
-                            if (field.q4CKF() && field.d6vDpZ() != u.xn())
+                            if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
                                 if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                 {
-                                    if (DateTime.TryParse(item.TqrxlZ()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
+                                    if (DateTime.TryParse(item.TqrxlZ()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         // Same offset and date-only rule as the other overload.
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
                                     }
                                     else
                                     {
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = DateTime.MinValue;
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                 {
                                     // Same rule: the value is parsed as double.
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.GetInternalName()].ToString()))
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.TqrxlZ()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                 {
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.GetInternalName()].ToString()))
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.TqrxlZ()[field.GetInternalName()].ToString());
                                     else
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0.0;
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
                                 {
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.GetInternalName()].ToString()))
                                     {
-                                        if (item.TqrxlZ()[field.d6vDpZ()].ToString() == u.vr())
-                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xu();
+                                        if (item.TqrxlZ()[field.GetInternalName()].ToString() == u.vr())
+                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xu();
                                         else
-                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xv();
+                                            this.qFzLeZ[field.GetInternalName() + u.xp()] = u.xv();
                                     }
                                     else
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = "";
+                                        this.qFzLeZ[field.GetInternalName() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.TqrxlZ()[field.d6vDpZ()].ToString();
+                                    this.qFzLeZ[field.GetInternalName() + u.xp()] = item.TqrxlZ()[field.GetInternalName()].ToString();
                             }
                         }
                     }

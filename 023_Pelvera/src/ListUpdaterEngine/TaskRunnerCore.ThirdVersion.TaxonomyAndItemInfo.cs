@@ -66,7 +66,7 @@ namespace ListUpdaterEngine {
                                 // value goes to the field's own name, the label-and-GUID text to
                                 // the second field name. If the first write throws, the second is
                                 // skipped and the failure is only logged, not returned.
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.ytPx1Z(), ex.Message });
@@ -99,7 +99,7 @@ namespace ListUpdaterEngine {
                                 if (wssId == -1 && !fo.Contains(field)) {
                                     fo.Add(field);
                                 }
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.ytPx1Z(), ex.Message });
@@ -121,7 +121,7 @@ namespace ListUpdaterEngine {
                     string trimmed = value.Trim();
                     // For this one field name, the value is written to a different column with a
                     // fixed prefix. No term lookup happens.
-                    if (field.d6vDpZ().Equals(u.apv(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                    if (field.GetInternalName().Equals(u.apv(), System.StringComparison.InvariantCultureIgnoreCase)) {
                         uqd8VZ(listItem, u.apw(), string.Concat(u.alb(), trimmed));
                     } else if (fs != null && fs.axc) {
                         // Empty entries are dropped, so "A;;B" and "A;B;" both give two labels.
@@ -166,7 +166,7 @@ namespace ListUpdaterEngine {
                                 if (wssId == -1 && !fo.Contains(field)) {
                                     fo.Add(field);
                                 }
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.ytPx1Z(), ex.Message });
@@ -210,7 +210,7 @@ namespace ListUpdaterEngine {
                                 if (wssId == -1 && !fo.Contains(field)) {
                                     fo.Add(field);
                                 }
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.ytPx1Z(), ex.Message });
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                             parentPath = text.Substring(0, separatorIndex).Trim();
                         }
                     }
-                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.d6vDpZ(), label, lcid);
+                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), label, lcid);
                     if (terms != null && terms.Length > 0) {
                         if (hasPath) {
                             foreach (Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term in terms) {
@@ -363,7 +363,7 @@ namespace ListUpdaterEngine {
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = fs.rjzlR(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.d6vDpZ(), new System.Guid(parentId), missingPath);
+                        created = fs.rjzlR(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), new System.Guid(parentId), missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;

@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
                         {
                             if (metaData.q4CKF())
                             {
-                                if (_metadataColumnsList.__n52f93d682d7c9df3b8bd9705.Contains(metaData.d6vDpZ()))
+                                if (_metadataColumnsList.__n52f93d682d7c9df3b8bd9705.Contains(metaData.GetInternalName()))
                                 {
                                     if (metaData.rtMrnZ() == string.Empty)
                                     {
@@ -412,7 +412,7 @@ namespace ListUpdaterEngine
                                         {
                                             if (Item != null)
                                             {
-                                                if (UsedByOtherConColumn(Item, metaData.d6vDpZ()))
+                                                if (UsedByOtherConColumn(Item, metaData.GetInternalName()))
                                                 {
                                                     _hasConflictingColumns = true;
 

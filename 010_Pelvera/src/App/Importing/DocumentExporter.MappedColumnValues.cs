@@ -181,28 +181,28 @@ namespace App.Importing
 							storedValue = ImportMessages.cfu() + message;
 							// The item receives the bare message, while storedValue gets the
 							// cfu-prefixed form used only in the error log.
-							file.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), message);
+							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
 						}
 						else if (!(String.Equals(currentField.ytPx1Z(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cfv(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cfw(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.avw(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbr(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cfx(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.awh(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbo(), StringComparison.InvariantCultureIgnoreCase)))
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cfv(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cfw(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.avw(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbr(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cfx(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.awh(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbo(), StringComparison.InvariantCultureIgnoreCase)))
 						{
 							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
 							// For the three cfy/cfz/cga types, the field is marked Local before
 							// the value is converted, so stored dates are read as local time.
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
-								file.__na8e3d726f580eb7071e9ef5a(currentField.d6vDpZ(), System.DateTimeKind.Local);
+								file.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.BAdatZ(currentValue, ref message, ref storedValue, false);
-							file.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), storedValue);
+							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
@@ -236,7 +236,7 @@ namespace App.Importing
 								result = result + ImportMessages.cft();
 							}
 							storedValue = ImportMessages.cfu() + message;
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), message);
+							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
 						}
 						else if (!(String.Equals(currentField.ytPx1Z(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.ytPx1Z(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
@@ -248,10 +248,10 @@ namespace App.Importing
 							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
-								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.d6vDpZ(), System.DateTimeKind.Local);
+								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.BAdatZ(currentValue, ref message, ref storedValue, false);
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), storedValue);
+							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
@@ -572,7 +572,7 @@ namespace App.Importing
 							{
 								contentType = candidate;
 								currentTargetField.BAdatZ(contentType.xRXJGZ, ref name, ref resolvedValue, false);
-								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.d6vDpZ(), resolvedValue);
+								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{
@@ -600,9 +600,9 @@ namespace App.Importing
 								// display name and the target field its id; name and resolvedValue
 								// are reused as scratch refs between the two calls.
 								currentSourceField.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.d6vDpZ(), resolvedValue);
+								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.GetInternalName(), resolvedValue);
 								currentTargetField.BAdatZ(contentType.xRXJGZ, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.d6vDpZ(), resolvedValue);
+								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{

@@ -165,23 +165,23 @@ namespace App.Importing
                                             from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.ytPx1Z(), theColumn.ColumnName, true) == 0 || String.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
                                             select new ColumnPair<DataColumn, CacheKey>(theColumn, listField);
 
-                                        // A field whose d6vDpZ() equals
-                                        // __n33dd9be01c7f2c7e64f0c2fe() has its d6vDpZ() recorded
+                                        // A field whose GetInternalName() equals
+                                        // __n33dd9be01c7f2c7e64f0c2fe() has its GetInternalName() recorded
                                         // here, before the dIif0 check for the same field, so that
                                         // check then excludes it. List.Contains uses ordinal,
                                         // case-sensitive equality, so names that differ only in
                                         // case are treated as different.
                                         if (
-                                            listField.d6vDpZ() ==
+                                            listField.GetInternalName() ==
                                                 listField.__n33dd9be01c7f2c7e64f0c2fe()
                                                 &&
                                                 !processedNames.Contains(
-                                                    listField.d6vDpZ()
+                                                    listField.GetInternalName()
                                                 )
                                         )
                                         {
                                             processedNames.Add(
-                                                listField.d6vDpZ()
+                                                listField.GetInternalName()
                                             );
                                         }
 
@@ -248,7 +248,7 @@ namespace App.Importing
                                             }
                                         }
 
-                                        // Special-field detection compares d6vDpZ() ordinally and
+                                        // Special-field detection compares GetInternalName() ordinally and
                                         // case-sensitively. The three cases are exclusive for one
                                         // field, but across fields the last match wins: aee,
                                         // sdTYiZ and aef hold the last matching field, or stay
@@ -260,7 +260,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -273,7 +273,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -286,7 +286,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -355,9 +355,9 @@ namespace App.Importing
 
 
                                         // A field enters dIif0 only when all of these hold:
-                                        // __nebf296fcac8fda7c76028b0c() is true, its d6vDpZ() is
+                                        // __nebf296fcac8fda7c76028b0c() is true, its GetInternalName() is
                                         // not a reserved name (ignoring case), it is not in aeg,
-                                        // its d6vDpZ() is not in processedNames, and it is not
+                                        // its GetInternalName() is not in processedNames, and it is not
                                         // listed already. This check must come after the aeg and
                                         // processedNames updates for the same field, or mapped
                                         // fields would also be reported as unmapped.
@@ -368,7 +368,7 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
@@ -378,7 +378,7 @@ namespace App.Importing
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -414,20 +414,20 @@ namespace App.Importing
                                     {
                                         if (
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                                 ==
                                             listField
                                                 .__n33dd9be01c7f2c7e64f0c2fe()
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                         )
                                         {
                                             processedNames.Add(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             );
                                         }
 
@@ -438,7 +438,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -451,7 +451,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -464,7 +464,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -532,14 +532,14 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -557,7 +557,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -570,7 +570,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -583,7 +583,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -667,19 +667,19 @@ namespace App.Importing
                                 {
                                     if (
                                         listField
-                                            .d6vDpZ() ==
+                                            .GetInternalName() ==
                                             listField
                                                 .__n33dd9be01c7f2c7e64f0c2fe()
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                     )
                                     {
                                         processedNames.Add(
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                         );
                                     }
 
@@ -690,7 +690,7 @@ namespace App.Importing
                                             String
                                                 .Equals(
                                                     listField
-                                                        .d6vDpZ(),
+                                                        .GetInternalName(),
                                                     ImportMessages
                                                         .Л()
                                                 )
@@ -703,7 +703,7 @@ namespace App.Importing
                                             String
                                                 .Equals(
                                                     listField
-                                                        .d6vDpZ(),
+                                                        .GetInternalName(),
                                                     ImportMessages
                                                         .awi()
                                                 )
@@ -716,7 +716,7 @@ namespace App.Importing
                                             String
                                                 .Equals(
                                                     listField
-                                                        .d6vDpZ(),
+                                                        .GetInternalName(),
                                                     ImportMessages
                                                         .awj()
                                                 ) &&
@@ -784,14 +784,14 @@ namespace App.Importing
                                         !System.Linq.Enumerable.Contains(
                                             reservedNames,
                                             listField
-                                                .d6vDpZ(),
+                                                .GetInternalName(),
                                             StringComparer
                                                 .InvariantCultureIgnoreCase
                                         )
                                         &&
                                         !processedNames.Contains(
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                         )
                                         &&
                                         !dIif0
@@ -838,19 +838,19 @@ namespace App.Importing
                                     {
                                         if (
                                             listField
-                                                .d6vDpZ() ==
+                                                .GetInternalName() ==
                                                 listField
                                                     .__n33dd9be01c7f2c7e64f0c2fe()
                                                 &&
                                                 !processedNames.Contains(
                                                     listField
-                                                        .d6vDpZ()
+                                                        .GetInternalName()
                                                 )
                                         )
                                         {
                                             processedNames.Add(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             );
                                         }
 
@@ -1089,7 +1089,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -1102,7 +1102,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -1115,7 +1115,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -1185,7 +1185,7 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
@@ -1195,7 +1195,7 @@ namespace App.Importing
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -1229,20 +1229,20 @@ namespace App.Importing
                                     {
                                         if (
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                                 ==
                                             listField
                                                 .__n33dd9be01c7f2c7e64f0c2fe()
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                         )
                                         {
                                             processedNames.Add(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             );
                                         }
 
@@ -1416,7 +1416,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -1429,7 +1429,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -1442,7 +1442,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -1510,7 +1510,7 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
@@ -1520,7 +1520,7 @@ namespace App.Importing
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -1533,7 +1533,7 @@ namespace App.Importing
                                     }
                                     catch (Exception ex)
                                     {
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awy(), new object[] { ex.Message, listField.d6vDpZ() });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awy(), new object[] { ex.Message, listField.GetInternalName() });
                                     }
                                 }
                             }
@@ -1614,19 +1614,19 @@ namespace App.Importing
         public Dictionary<string, CacheKey> ItemsByAlias { get { return aer; } }
 
         /// <summary>
-        /// Null when no field's d6vDpZ() equals Л(); when several do, it holds the last one in
+        /// Null when no field's GetInternalName() equals Л(); when several do, it holds the last one in
         /// field order.
         /// </summary>
         public CacheKey TitleItem { get { return aee; } }
 
         /// <summary>
-        /// Null when no field's d6vDpZ() equals awi(); when several do, it holds the last one in
+        /// Null when no field's GetInternalName() equals awi(); when several do, it holds the last one in
         /// field order.
         /// </summary>
         public CacheKey SecondaryItem { get { return sdTYiZ; } }
 
         /// <summary>
-        /// Needs both d6vDpZ() equal to awj() and __nb0abfb095c5eae6afe17cf63() equal to awk().
+        /// Needs both GetInternalName() equal to awj() and __nb0abfb095c5eae6afe17cf63() equal to awk().
         /// Null when no field qualifies, otherwise the last qualifying field.
         /// </summary>
         public CacheKey CategoryItem { get { return aef; } }

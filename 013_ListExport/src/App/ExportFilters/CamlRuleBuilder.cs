@@ -916,7 +916,7 @@ namespace App.ExportFilters {
                 __n9571a7e38acef1757c493517.ColumnDefinition column = FindColumn(columns, lowerInvariant);
                 if (column != null)
                 {
-                    fieldName = column.d6vDpZ();
+                    fieldName = column.GetInternalName();
                     fieldType = column.__nb0abfb095c5eae6afe17cf63();
                 }
                 string str2 = rule.Substring(num2 + 1).Trim();
@@ -1311,7 +1311,7 @@ namespace App.ExportFilters {
             __n9571a7e38acef1757c493517.ColumnDefinition column = null;
             foreach (__n9571a7e38acef1757c493517.ColumnDefinition candidate in columns)
             {
-                if (string.Equals(candidate.d6vDpZ(), name, StringComparison.InvariantCultureIgnoreCase))
+                if (string.Equals(candidate.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase))
                 {
                     return candidate;
                 }

@@ -39,7 +39,7 @@ namespace App.Resources
                 // For example, the field-type check for OutcomeChoice must run before Choice and
                 // MultiChoice, and type-name checks earlier in the chain take priority over later
                 // ones.
-                if (string.Equals(headerHandler.d6vDpZ(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.d6vDpZ(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText416() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime))
+                if (string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText416() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime))
                 {
                     return new DateTimeMetadata(headerHandler, defaultValue, siteId, targetTimeZoneInfo, prefixCharacterForNumericValue, taskId);
                 }
@@ -112,7 +112,7 @@ namespace App.Resources
             {
                 // Any failure while building a specific resolver falls through to
                 // PassThroughMetadata, so that column is exported with its default rendering.
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(taskId, headerHandler.d6vDpZ(), StringTable.DecodeAt24388Len40(), new string[] { StringTable.DecodeAt23328Len28(), exc2.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(taskId, headerHandler.GetInternalName(), StringTable.DecodeAt24388Len40(), new string[] { StringTable.DecodeAt23328Len28(), exc2.Message });
             }
             return new PassThroughMetadata(headerHandler, defaultValue, taskId);
         }
@@ -290,7 +290,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -313,7 +313,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             return DefaultValue;
         }
@@ -339,7 +339,7 @@ namespace App.Resources
                     }
                     catch (Exception exc2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt17244Len36(), exc2.Message });
+                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt17244Len36(), exc2.Message });
                     }
                 }
             }
@@ -376,7 +376,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -402,7 +402,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             return DefaultValue;
         }
@@ -434,7 +434,7 @@ namespace App.Resources
                     }
                     catch (Exception exc2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, StringTable.DecodeAt16730Len42(), StringTable.DecodeAt5336Len22(), new string[] { Field.d6vDpZ(), exc2.Message });
+                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, StringTable.DecodeAt16730Len42(), StringTable.DecodeAt5336Len22(), new string[] { Field.GetInternalName(), exc2.Message });
                     }
                 }
             }
@@ -461,7 +461,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt15704Len32(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt15704Len32(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -574,7 +574,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt11974Len36(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt11974Len36(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             // This is reached when the value parses as neither an int nor a double, or when an
             // exception occurs. In those cases the export text is empty rather than the raw value.
@@ -610,7 +610,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt10916Len50(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt10916Len50(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }

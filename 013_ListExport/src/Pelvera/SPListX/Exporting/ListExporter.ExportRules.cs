@@ -1013,34 +1013,34 @@ namespace Pelvera.SPListX.Exporting
                                 field.ytPx1Z(),
                                               StringComparison.
                                                   InvariantCultureIgnoreCase)
-                                && field.d6vDpZ() != b.ar.Ѓ() &&
-                                !XDP31.Columns.Contains(field.d6vDpZ()))
+                                && field.GetInternalName() != b.ar.Ѓ() &&
+                                !XDP31.Columns.Contains(field.GetInternalName()))
                             {
                                 // Fields of type Έ get DateTime columns, types Ή and Є get double
                                 // columns, and every other type is stored as string.
                                 if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Έ())
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(DateTime)))
                                         ;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Ή())
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(double)));
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Є())
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(double)));
                                 }
                                 else
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(string)));
                                 }
 

@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
 				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in br3p0Z.bns)
 				{
 					dataColumn = default(aa);
-					dispName = enmDCol.d6vDpZ();
+					dispName = enmDCol.GetInternalName();
 					dataColumn = (aa)he[dispName];
 					value = null;
 

@@ -602,7 +602,7 @@ namespace Pelvera.SPListX.Exporting
                 foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.azk)
                 {
                     field = new ac();
-                    fieldKey = column.d6vDpZ();
+                    fieldKey = column.GetInternalName();
                     // Every column key in br3p0Z.azk must already have an entry in gb. The entry
                     // is updated and stored back at the same key.
                     field = (ac)gb[fieldKey];
@@ -812,9 +812,9 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     dr = column.BYp5WZ();
 
-                                    if (gb.ContainsKey(column.d6vDpZ()))
+                                    if (gb.ContainsKey(column.GetInternalName()))
                                     {
-                                        field = (ac)gb[column.d6vDpZ()];
+                                        field = (ac)gb[column.GetInternalName()];
                                         if (field.te != null)
                                         {
                                             // Size fields are scaled through jq. If the text does

@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                                 // user typed. Conditions then use the list's exact names, not the
                                 // user's casing.
                                 subRules.DisplayName = column.ytPx1Z();
-                                subRules.InternalName = column.d6vDpZ();
+                                subRules.InternalName = column.GetInternalName();
                                 relation = subRules.Relation;
                                 // The untrimmed rule text is kept because the or and and-not
                                 // checks below compare against it. The trimmed text in
@@ -271,7 +271,7 @@ namespace Pelvera.SPListX.Exporting
                                 string originalRule;
                                 subRules = rules.SubRules;
                                 subRules.DisplayName = column.ytPx1Z();
-                                subRules.InternalName = column.d6vDpZ();
+                                subRules.InternalName = column.GetInternalName();
                                 relation = subRules.Relation;
                                 originalRule = rules.InternalRule;
                                 rules.InternalRule = rules.InternalRule.TrimStart(trimChars);

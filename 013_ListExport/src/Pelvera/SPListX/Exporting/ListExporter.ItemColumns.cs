@@ -295,7 +295,7 @@ namespace Pelvera.SPListX.Exporting
 					// The column struct is copied out of hy, changed, and stored back under the
 					// same key. Without the write-back, changes to wu would be lost.
 					column = default(ak);
-					text = item.d6vDpZ();
+					text = item.GetInternalName();
 					column = (ak)hy[text];
 					obj = null;
 					if (useFieldValues)
@@ -723,9 +723,9 @@ namespace Pelvera.SPListX.Exporting
 								try
 								{
 									km = field.BYp5WZ();
-									if (hy.ContainsKey(field.d6vDpZ()))
+									if (hy.ContainsKey(field.GetInternalName()))
 									{
-										column = (ak)hy[field.d6vDpZ()];
+										column = (ak)hy[field.GetInternalName()];
 										if (column.wu != null)
 										{
 											// Each field writes exactly one cell, empty when it

@@ -106,10 +106,10 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 {
                                     viewColumns.Add(column);
-                                    if (!hy.Contains(column.d6vDpZ()))
+                                    if (!hy.Contains(column.GetInternalName()))
                                     {
                                         {
-                                            hy.Add(column.d6vDpZ(), new ak(column));
+                                            hy.Add(column.GetInternalName(), new ak(column));
                                         }
                                     }
                                     metadataColumns.Add(new MetadataColumn(column));
@@ -132,10 +132,10 @@ namespace Pelvera.SPListX.Exporting
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.bqy)
                             {
                                 {
-                                    if (!hy.Contains(column.d6vDpZ()))
+                                    if (!hy.Contains(column.GetInternalName()))
                                     {
                                         {
-                                            hy.Add(column.d6vDpZ(), new ak(column));
+                                            hy.Add(column.GetInternalName(), new ak(column));
                                         }
                                     }
                                 }
@@ -155,10 +155,10 @@ namespace Pelvera.SPListX.Exporting
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.bqy)
                     {
                         {
-                            if (!hy.Contains(column.d6vDpZ()))
+                            if (!hy.Contains(column.GetInternalName()))
                             {
                                 {
-                                    hy.Add(column.d6vDpZ(), new ak(column));
+                                    hy.Add(column.GetInternalName(), new ak(column));
                                 }
                             }
                             metadataColumns.Add(new MetadataColumn(column));
@@ -989,10 +989,10 @@ namespace Pelvera.SPListX.Exporting
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in columnSet.bqy)
                             {
                                 {
-                                    if (!hy.ContainsKey(column.d6vDpZ()))
+                                    if (!hy.ContainsKey(column.GetInternalName()))
                                     {
                                         {
-                                            hy.Add(column.d6vDpZ(), new ak(column));
+                                            hy.Add(column.GetInternalName(), new ak(column));
                                         }
                                     }
                                 }

@@ -111,9 +111,9 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A field is matched to a column by display name, ignoring case.
                                 // Columns whose internal name is bg.г() are skipped.
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
-                                    columnName = column.d6vDpZ();
+                                    columnName = column.GetInternalName();
                                     // Convert.ToString turns a missing or null field into an empty
                                     // string, which the branches below store as DBNull.
                                     value = System.Convert.ToString(item.TqrxlZ()[columnName]);
@@ -184,7 +184,7 @@ namespace Pelvera.SPListX.Exporting
                                         // The attribute is looked up under the prefix bg.beu()
                                         // plus the column's internal name, HTML-decoded so that
                                         // escaped characters in that name match the XML attribute.
-                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
                                         if (element.HasAttribute(attributeName))
                                         {
                                             value = element.Attributes[attributeName].Value;
@@ -260,9 +260,9 @@ namespace Pelvera.SPListX.Exporting
                         {
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
-                                    columnName = column.d6vDpZ();
+                                    columnName = column.GetInternalName();
                                     value = System.Convert.ToString(folder.TqrxlZ()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
@@ -318,7 +318,7 @@ namespace Pelvera.SPListX.Exporting
                                     else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
                                     {
                                         XmlElement element = folder.__na9167ef792f304e3461429b5();
-                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
                                         if (element.HasAttribute(attributeName))
                                         {
                                             value = element.Attributes[attributeName].Value;
@@ -388,9 +388,9 @@ namespace Pelvera.SPListX.Exporting
                         {
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
-                                    columnName = column.d6vDpZ();
+                                    columnName = column.GetInternalName();
                                     value = System.Convert.ToString(file.TqrxlZ()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
@@ -446,7 +446,7 @@ namespace Pelvera.SPListX.Exporting
                                     else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
                                     {
                                         XmlElement element = file.OLJY9();
-                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
                                         if (element.HasAttribute(attributeName))
                                         {
                                             value = element.Attributes[attributeName].Value;

@@ -366,7 +366,7 @@ namespace Pelvera.SPListX.Exporting
                p_listSchema = new eVnf1Z(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, false);
            }
            this.ej = p_listSchema.Eeava;
-           // gb is built only when read-only columns are excluded. It is keyed by d6vDpZ(), and
+           // gb is built only when read-only columns are excluded. It is keyed by GetInternalName(), and
            // for a duplicate key the first field wins.
            if (this.fz.Metadata.ExportMetadataColumns != Model.MetadataOptions.MetadataColumnOption.IncludeReadOnlyColumns) 
            {
@@ -380,8 +380,8 @@ namespace Pelvera.SPListX.Exporting
                    this.gb = new Hashtable();
                    foreach (ListField field in p_listSchema.azk)
                    {
-                       if(!this.gb.ContainsKey(field.d6vDpZ()))
-                           this.gb.Add(field.d6vDpZ(), new ac(field));
+                       if(!this.gb.ContainsKey(field.GetInternalName()))
+                           this.gb.Add(field.GetInternalName(), new ac(field));
                    }
                }
                catch (Exception ex)

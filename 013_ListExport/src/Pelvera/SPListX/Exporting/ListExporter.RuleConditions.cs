@@ -77,7 +77,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     subRule = rule.SubRules;
                                     subRule.DisplayName = field.ytPx1Z();
-                                    subRule.InternalName = field.d6vDpZ();
+                                    subRule.InternalName = field.GetInternalName();
 
                                     string relation = subRule.Relation;
                                     string ruleOperator = rule.InternalRule;
@@ -296,7 +296,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     subRule = rule.SubRules;
                                     subRule.DisplayName = field.ytPx1Z();
-                                    subRule.InternalName = field.d6vDpZ();
+                                    subRule.InternalName = field.GetInternalName();
 
                                     string relation = subRule.Relation;
                                     string ruleOperator = rule.InternalRule;

@@ -985,13 +985,13 @@ namespace Pelvera.SPListX.Exporting
                     ruleFilter.yt = string.Empty;
                     string eventValue = string.Empty;
                     b.ae.tu(rule.DisplayRule, ref ruleFilter.yt, ref eventValue);
-                    // Each rule's placeholder yt is replaced by the matching field's d6vDpZ()
+                    // Each rule's placeholder yt is replaced by the matching field's GetInternalName()
                     // value when a field matches. Otherwise it is replaced by the eventValue
                     // parsed from the rule.
                     IEnumerable<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> field = iRmysZ.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>().Where(ruleFilter.ZJmZmZ);
                     if (field.Count() > 0)
                     {
-                        clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().d6vDpZ());
+                        clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().GetInternalName());
                     }
                     else
                     {

@@ -157,11 +157,11 @@ namespace Pelvera.SPListX.Exporting
                         b.f.bs(exportRule.DisplayRule, ref fieldName, ref text);
 
                         // A field with a matching display name has its name replaced in the query
-                        // by the internal name from d6vDpZ. Otherwise the rule's own text is used.
+                        // by the internal name from GetInternalName. Otherwise the rule's own text is used.
                         var matches = from field in iRmysZ.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>() where field.EvJwZ() == fieldName select field;
                         if (matches.Count() > 0)
                         {
-                            clImz = clImz.Replace(fieldName, matches.FirstOrDefault().d6vDpZ());
+                            clImz = clImz.Replace(fieldName, matches.FirstOrDefault().GetInternalName());
                         }
                         else
                         {

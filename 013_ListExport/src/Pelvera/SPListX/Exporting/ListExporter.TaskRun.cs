@@ -688,9 +688,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         viewFields.Add(field);
                         // A field key that appears more than once keeps its first entry in gb.
-                        if (!gb.Contains(field.d6vDpZ()))
+                        if (!gb.Contains(field.GetInternalName()))
                         {
-                            gb.Add(field.d6vDpZ(), new ac(field));
+                            gb.Add(field.GetInternalName(), new ac(field));
                         }
                         availableColumnsList.Add(new MetadataColumn(field));
                     }
@@ -707,9 +707,9 @@ namespace Pelvera.SPListX.Exporting
                     gb = new Hashtable();
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in br3p0Z.azk)
                     {
-                        if (!gb.Contains(field.d6vDpZ()))
+                        if (!gb.Contains(field.GetInternalName()))
                         {
-                            gb.Add(field.d6vDpZ(), new ac(field));
+                            gb.Add(field.GetInternalName(), new ac(field));
                         }
                     }
                 }
@@ -722,9 +722,9 @@ namespace Pelvera.SPListX.Exporting
                 gb = new Hashtable();
                 foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in br3p0Z.azk)
                 {
-                    if (!gb.Contains(field.d6vDpZ()))
+                    if (!gb.Contains(field.GetInternalName()))
                     {
-                        gb.Add(field.d6vDpZ(), new ac(field));
+                        gb.Add(field.GetInternalName(), new ac(field));
                     }
                     availableColumnsList.Add(new MetadataColumn(field));
                 }

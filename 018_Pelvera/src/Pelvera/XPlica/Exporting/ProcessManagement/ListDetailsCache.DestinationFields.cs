@@ -42,7 +42,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         if (_taskSettings.Lookup.UseInternalNameForMapping)
                         {
                             cFields = from dField in _destinationList.__nec6e1c77fb34b500939e1aa0().Cast<IContentTypeField>()
-                                      where string.Equals(dField.d6vDpZ(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
+                                      where string.Equals(dField.GetInternalName(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
                                       select dField;
                         }
                         else
@@ -167,7 +167,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         /// <summary>
         /// First the candidate fields are collected from both lists. Then a candidate is kept only
-        /// when its d6vDpZ() equals the __n33dd9be01c7f2c7e64f0c2fe() value of some field in either
+        /// when its GetInternalName() equals the __n33dd9be01c7f2c7e64f0c2fe() value of some field in either
         /// list. The two fixed names below are then added directly when they exist.
         /// </summary>
         private void PrepareTaxonomyHiddenNoteFields()
@@ -196,12 +196,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     foreach (IContentTypeField sField in _sourceList.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (ctField.d6vDpZ() == sField.__n33dd9be01c7f2c7e64f0c2fe())
+                        if (ctField.GetInternalName() == sField.__n33dd9be01c7f2c7e64f0c2fe())
                             _taxonomyHiddenNoteFields.Add(ctField);
                     }
                     foreach (IContentTypeField dField in _destinationList.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (ctField.d6vDpZ() == dField.__n33dd9be01c7f2c7e64f0c2fe())
+                        if (ctField.GetInternalName() == dField.__n33dd9be01c7f2c7e64f0c2fe())
                             _taxonomyHiddenNoteFields.Add(ctField);
                     }
                 }

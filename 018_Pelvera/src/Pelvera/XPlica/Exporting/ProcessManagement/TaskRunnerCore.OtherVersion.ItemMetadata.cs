@@ -879,7 +879,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // in the summary instead of as exceptions.
                             message = field.BAdatZ(value, ref assignedValue, ref storedValue);
                         }
-                        file.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), storedValue);
+                        file.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
                     }
                 }
             }
@@ -937,11 +937,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // value is written.
                     if (dv.__n44743630dc4ac83e8f128480() == 1)
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), storedValue);
+                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
                     }
                     else
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), assignedValue);
+                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
                     }
 
                 }
@@ -1041,11 +1041,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         message = field.BAdatZ(value, ref assignedValue, ref storedValue);
                     }
                     if (setValue)
-                        listItem.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), assignedValue);
+                        listItem.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
 
                     // Assigning the field named Ι also sets aet to fn and records fn in fr, which
                     // G6XRp and kz later use.
-                    if ((field.d6vDpZ() == s8MOg.p.Ι()))
+                    if ((field.GetInternalName() == s8MOg.p.Ι()))
                     {
                         listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.aet(), fn);
                         fr = fn;

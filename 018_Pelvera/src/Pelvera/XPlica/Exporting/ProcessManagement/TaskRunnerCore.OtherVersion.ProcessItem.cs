@@ -526,7 +526,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             sTargetItemColumn = item;
                             // A null field value throws here, and the catch block then leaves
                             // sColumnValue empty.
-                            sColumnValue = s_spitemad.TqrxlZ()[item.d6vDpZ()].ToString();
+                            sColumnValue = s_spitemad.TqrxlZ()[item.GetInternalName()].ToString();
                             if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 // For a user column, only the text after the first separator is
                                 // kept. If the target site cannot resolve that login, the stripped
@@ -584,7 +584,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
                         if (string.Compare(item.ytPx1Z(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
-                            sColumnValue = s_spitemad.TqrxlZ()[item.d6vDpZ()].ToString();
+                            sColumnValue = s_spitemad.TqrxlZ()[item.GetInternalName()].ToString();
                             if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
