@@ -137,7 +137,7 @@ namespace __n9571a7e38acef1757c493517
         public string GetCultureName() { return new System.Globalization.CultureInfo(_list.ParentWeb.LCID).Name; }
 
         /// <summary>The web node the list is in.</summary>
-        public ListNode KsvQaZ() { return new ListNode(_list.ParentWeb); }
+        public ListNode GetWeb() { return new ListNode(_list.ParentWeb); }
 
         public void Dispose()
         {

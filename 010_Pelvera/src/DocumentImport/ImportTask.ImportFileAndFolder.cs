@@ -157,7 +157,7 @@ namespace DocumentImport
                             }
                             else {
                                 string createdUserId = string.Empty;
-                                string createdUserName = parentSet.KsvQaZ().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
+                                string createdUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdUserName);
                             }
                             if (xl != null && xl.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
@@ -165,7 +165,7 @@ namespace DocumentImport
                             }
                             else {
                                 string modifiedUserId = string.Empty;
-                                string modifiedUserName = parentSet.KsvQaZ().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
+                                string modifiedUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(), modifiedUserName);
                             }
                         }
@@ -250,7 +250,7 @@ namespace DocumentImport
                                     else {
                                         // The extra preparation call is made only when the request
                                         // manager reports level 2 or higher.
-                                        if ((int)parentSet.KsvQaZ().RequestManager.xFLKoZ()>=2) {
+                                        if ((int)parentSet.GetWeb().RequestManager.xFLKoZ()>=2) {
                                             targetSource.__nbcc0a91c7bd58cc4d081c7cc();
                                         }
                                         // A bqf-prefixed type is never used on this path; it is
@@ -401,7 +401,7 @@ namespace DocumentImport
                         }
                         // Permissions are mapped from NTFS only on server versions above 1. A
                         // retry skips it so permissions are not applied twice.
-                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1) {
+                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1) {
                             if (wa) {
                                 if (!isRetry) {
                                     if(e.dnn){
@@ -422,7 +422,7 @@ namespace DocumentImport
                         // Content approval is applied for the two named task types, on SharePoint
                         // Online, or whenever folder approval is set to something other than
                         // DoNotChange.
-                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
+                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
                             adc(parentSet, targetSource, outcome.dmv);
                         }
                     }

@@ -218,8 +218,8 @@ namespace DocumentImport
                             // These lengths include the server-side root prefix, because the
                             // limits apply to the whole stored path and not just the
                             // library-relative part.
-                            string fullPath = ResultStream.KsvQaZ().__n35486bd99d56c30be7b46863() + Messages.Й() + targetFilePath;
-                            string parentFullPath = ResultStream.KsvQaZ().__n35486bd99d56c30be7b46863() + Messages.Й() + targetUrl;
+                            string fullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetFilePath;
+                            string parentFullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetUrl;
                             string extension = string.Empty;
                             string baseName = targetFileName;
                             string shortName = targetFileName;
@@ -232,7 +232,7 @@ namespace DocumentImport
                                 extension = shortName.Substring(shortName.LastIndexOf(Messages.bkq()));
                                 baseName = shortName.Substring(0, shortName.LastIndexOf(Messages.bkq()));
                             }
-                            if (ResultStream.KsvQaZ().RequestManager.__n78bfdc7f811c06f6192cf353())
+                            if (ResultStream.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())
                             {
                                 // Remote paths are capped at 250 characters here and 260
                                 // otherwise; the base name is cut so that parent path plus name
@@ -460,7 +460,7 @@ namespace DocumentImport
                                         // When the value reported by this remote object is above
                                         // 2, the folder inherits dni from the request. At 2 or
                                         // below, dni is always set to true.
-                                        if ((int)folderSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
+                                        if ((int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
                                         {
                                             folderRequest.dni = request.dnu;
                                         }
@@ -666,7 +666,7 @@ namespace DocumentImport
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
                                                     // so subfolders get dnu = false.
-                                                    if (folderSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
+                                                    if (folderSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                         inheritFlag = false;

@@ -168,14 +168,14 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.FHnhGZ = info.KsvQaZ().__n35486bd99d56c30be7b46863();
+				this.FHnhGZ = info.GetWeb().__n35486bd99d56c30be7b46863();
 				this.PqdTaZ = info.xmaZdZ().__n75d6f53eed260574c386292f();
 				this.index = absoluteIndex;
 				// Records CompletedSize when the request is built, before OnCollect can reset it
 				// to 0 at the start of a block.
 				this.blockStartIndex = this.task.CompletedSize;
 				
-				this.WpXGV = this.task.ResultStream.KsvQaZ();
+				this.WpXGV = this.task.ResultStream.GetWeb();
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
@@ -348,12 +348,12 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.FHnhGZ = info.KsvQaZ().__n35486bd99d56c30be7b46863();
+				this.FHnhGZ = info.GetWeb().__n35486bd99d56c30be7b46863();
 				this.PqdTaZ = info.xmaZdZ().__n75d6f53eed260574c386292f();
 				this.subItemIndex = index;
 				this.blockStartIndex = this.task.CompletedSize;
 				
-				this.WpXGV = this.task.ResultStream.KsvQaZ();
+				this.WpXGV = this.task.ResultStream.GetWeb();
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				

@@ -1,6 +1,6 @@
 // The program's own remote object model (hashed namespace) under the names the engine ListExporter (ExportJobBase
 // half) calls it by, over 032's SharePoint object model: the same meaning under the same hashed name on each class
-// (…a125… the url, …75d6… the id, …0fc5…/…d0fc… created/modified, …b51a… the version, xmaZdZ the list, KsvQaZ the
+// (…a125… the url, …75d6… the id, …0fc5…/…d0fc… created/modified, …b51a… the version, xmaZdZ the list, GetWeb the
 // web). Members of classes of the RemoteObjectModel project are extension methods here.
 using System;
 using System.Collections;
@@ -170,7 +170,7 @@ namespace __n9571a7e38acef1757c493517
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _folder.TimeModified; }
         public bool __ncaf97de34d89f8a7e0b0c006() { return _folder.Exists; }
         public ExportContext xmaZdZ() { return GetContext(); }
-        public ListNode KsvQaZ() { return new ListNode(_folder.ParentWeb); }
+        public ListNode GetWeb() { return new ListNode(_folder.ParentWeb); }
         public ExportItemInfo GetFolder() { return this; }
         /// <summary>The document set the folder is (null for a plain folder).</summary>
         public ExportItemInfo GetDocumentSet() { return null; }
@@ -285,7 +285,7 @@ namespace ListExport
         public static string GetLogicalPath(this ExportContext list) { return list.GetServerRelativeUrl(); }
         public static __n456d25e4a4fa10c95adecd8b GetColumnDetails(this ExportContext list) { return list.__nec6e1c77fb34b500939e1aa0(); }
         public static __n456d25e4a4fa10c95adecd8b GetExportColumns(this ExportContext list) { return list.__nec6e1c77fb34b500939e1aa0(); }
-        public static ListNode KsvQaZOf(this ExportContext list) { return list.KsvQaZ(); }
+        public static ListNode KsvQaZOf(this ExportContext list) { return list.GetWeb(); }
         public static SPWeb GetCurrentWeb(this ExportContext list) { return list.GetParentWeb(); }
         public static ExportContext GetList(this ExportContext list) { return list; }
         public static string GetLocation(this ExportContext list) { return list.GetServerRelativeUrl(); }

@@ -379,7 +379,7 @@ namespace ListExport
                     // objType is passed by reference with Empty as its start value, and the
                     // returned object is cast below according to the type that comes back, so the
                     // cast and the type must always match.
-                    objSearchResults = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objType);
+                    objSearchResults = drDtpZ.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
@@ -397,7 +397,7 @@ namespace ListExport
                             // The relative path drops the web URL plus one separator character;
                             // for a web URL of 20 characters, the substring starts at index 21.
                             // When KSsPu is no longer than the web URL, the relative path is empty.
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
                         }
                         else
                         {
@@ -450,7 +450,7 @@ namespace ListExport
 
                         if (ShouldExportList(drDtpZ))
                         {
-                            ExportWithViews(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(KSsPu.Substring(drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
 
                         }
                         else
@@ -735,7 +735,7 @@ namespace ListExport
                     // type, it must also pass the matching object.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        objectResult = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        objectResult = drDtpZ.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     }
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
@@ -781,7 +781,7 @@ namespace ListExport
 
                         if (ShouldExportList(drDtpZ))
                         {
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
@@ -825,7 +825,7 @@ namespace ListExport
 
                         if (ShouldExportList(drDtpZ))
                         {
-                            ExportWithViews(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(KSsPu.Substring(drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {

@@ -96,7 +96,7 @@ namespace ListExport
                                         // Date-only output is applied only for online sites on
                                         // list type 1. Elsewhere a flagged date keeps its raw text
                                         // unchanged.
-                                        if (list.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPOnline 
+                                        if (list.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPOnline 
                                             && list.__n44743630dc4ac83e8f128480() == 1 
                                             && DateTime.TryParse(fieldSetting.pu.ToString(), culture, DateTimeStyles.None, out result))
                                         {
@@ -199,7 +199,7 @@ namespace ListExport
                                         {
                                             string pattern = __n9571a7e38acef1757c493517.AttachmentItem.C5vhlZ(value.ToString());
 
-                                            fieldSetting.pu = ExportConfig.KsvQaZ().ZGeodZ(pattern, UserNameQueryType.Online);
+                                            fieldSetting.pu = ExportConfig.GetWeb().ZGeodZ(pattern, UserNameQueryType.Online);
                                         }
                                     }
                                     catch (Exception ex)
@@ -671,7 +671,7 @@ namespace ListExport
 
                         // Version statistics are written only when the server major version is 16
                         // or higher and version data exists. Missing keys give empty cells.
-                        if (list.KsvQaZ().RequestManager.rPkULZ().RxXYXZ() >= 16 && versionInfo.Count > 0)
+                        if (list.GetWeb().RequestManager.rPkULZ().RxXYXZ() >= 16 && versionInfo.Count > 0)
                         {
                             try
                             {

@@ -79,8 +79,8 @@ namespace ListExport
                         Directory.CreateDirectory(item_dir);
                     }
 
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(item_dir, a.ExportStrings.aza()));
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(item_dir, a.ExportStrings.azb()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(item_dir, a.ExportStrings.aza()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(item_dir, a.ExportStrings.azb()));
                 }
                 else if (typeof(DocumentEntry).Equals(entry.GetType()))
                 {
@@ -102,8 +102,8 @@ namespace ListExport
                         Directory.CreateDirectory(library);
                     }
 
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(library, a.ExportStrings.aza()));
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(library, a.ExportStrings.azb()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(library, a.ExportStrings.aza()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(library, a.ExportStrings.azb()));
                 }
 
                 #endregion
@@ -306,7 +306,7 @@ namespace ListExport
             }
             catch (System.Exception ex)
             {
-                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.KsvQaZ().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
             }
             finally
             {
@@ -354,7 +354,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.KsvQaZ().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
                 }
             }
             return true;

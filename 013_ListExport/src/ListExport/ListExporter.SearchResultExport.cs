@@ -118,7 +118,7 @@ namespace ListExport
                                     {
                                         this.pv.drDtpZ = null;
                                         this.pv.drDtpZ = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
-                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
+                                        this.pv.ppyWz = this.pv.drDtpZ.GetWeb();
                                         this.pv.KSsPu = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
@@ -126,7 +126,7 @@ namespace ListExport
 
                                         __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
                                         this.pv.drDtpZ = folderRecord.xmaZdZ();
-                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
+                                        this.pv.ppyWz = this.pv.drDtpZ.GetWeb();
                                         this.pv.KSsPu = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
                                         // This overwrites the value set just above, so KSsPu ends
                                         // up as the folder's own value.
@@ -136,14 +136,14 @@ namespace ListExport
                                     {
                                         __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
                                         this.pv.drDtpZ = itemInfo.xmaZdZ();
-                                        this.pv.ppyWz = itemInfo.KsvQaZ();
+                                        this.pv.ppyWz = itemInfo.GetWeb();
                                         this.pv.KSsPu = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
                                         this.pv.drDtpZ = page.xmaZdZ();
-                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
+                                        this.pv.ppyWz = this.pv.drDtpZ.GetWeb();
                                         this.pv.KSsPu = page.__na125081a0ea7a5c88b26f709();
                                     }
                                 }
@@ -451,7 +451,7 @@ namespace ListExport
             {
                 this.pk = runnerCore;
                 this.drDtpZ = sourceList;
-                this.ppyWz = this.drDtpZ.KsvQaZ();
+                this.ppyWz = this.drDtpZ.GetWeb();
                 this.pj = destinationUrl;
                 this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
 
@@ -572,7 +572,7 @@ namespace ListExport
                         // For values below 2 the item is looked up by one value. Otherwise it is
                         // built from the fields of the result. Int32.Parse throws on text that is
                         // not a number, and that failure is recorded as status -11.
-                        if (this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
                         {
                             csomItem = this.drDtpZ.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
                         }
@@ -825,7 +825,7 @@ namespace ListExport
 
                     try
                     {
-                        if (this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
                         {
                             csomItem = this.drDtpZ.Ifpm9(itemResult.yOvfbZ());
                         }

@@ -227,9 +227,7 @@ namespace ExportApi
         /// <summary>The id the log entries about the list carry.</summary>
         public Guid ActionId => List.ID;
 
-        // The names the file tasks read the list by: its web, server-relative address and base type.
-        public ExportContext KsvQaZ() => GetWeb();
-
+        // The names the file tasks read the list by: its server-relative address and base type.
         public Task<string> __n3a21fcf66279c01ec0056d00() => Task.FromResult(List.ServerRelativeUrl);
 
         public SPBaseType __n44743630dc4ac83e8f128480() => List.BaseType;
@@ -333,7 +331,7 @@ namespace ExportApi
 
     public partial class ExportFile
     {
-        public ExportContext KsvQaZ() => GetList().GetWeb();
+        public ExportContext GetWeb() => GetList().GetWeb();
 
         /// <summary>Whether the item breaks permission inheritance.</summary>
         public Task<bool> __n4fa81ef9ed39e17295426489() => Target.IsUnique;
@@ -463,7 +461,7 @@ namespace ExportApi
     /// <summary>The item as the item and folder rules read it.</summary>
     public partial class ExportFile
     {
-        public ExportContext GetSite() => KsvQaZ();
+        public ExportContext GetSite() => GetWeb();
 
         public Task<ItemDetails> GetAuthorAsync() => nQbPw();
 
@@ -513,8 +511,6 @@ namespace ExportApi
         public Task<ExportItem> GetItemAsync() => new ExportEntry(Target).GetFolderAsync();
 
         public Task<string> GetTitleAsync() => Task.FromResult(GetList().GetTitle());
-
-        public ExportContext GetWeb() => KsvQaZ();
 
         public string GetItemId() => Target.ID;
 

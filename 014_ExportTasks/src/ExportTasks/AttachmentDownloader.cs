@@ -77,7 +77,7 @@ namespace ExportTasks
                 // fallback download.
                 string serverRelativePath = qx.__n35486bd99d56c30be7b46863();
                 string fileName = qx.RpBinZ();
-                string libraryPath = qy.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863();
+                string libraryPath = qy.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
                 string localFilePath = Path.Combine(_DestinationFolder, fileName);
                 bool isActionRequired = true;
 
@@ -468,7 +468,7 @@ namespace ExportTasks
             try
             {
                 string method = StringTable.н();
-                string siteUrl = qy.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863();
+                string siteUrl = qy.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
                 fileUrl = new Uri(new Uri(siteUrl), qx.__n35486bd99d56c30be7b46863()).OriginalString;
                 // Decoding before taking the substring means the relative path handed to the
                 // legacy call holds unescaped characters.

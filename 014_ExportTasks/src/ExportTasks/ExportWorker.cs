@@ -56,7 +56,7 @@ namespace ExportTasks
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.HvrGvZ.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = zp.x4GjlZ();
-                    string webUrl = zo.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863();
+                    string webUrl = zo.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
                     string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
                     // Without an item path the version is marked failed and the method returns
                     // before the SQLite record, the action log and the statistics are written, so
@@ -550,7 +550,7 @@ namespace ExportTasks
             string itemPath = string.Empty;
             try
             {
-                webUrl = zo.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863();
+                webUrl = zo.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
                 itemPath = await zo.__n3a21fcf66279c01ec0056d00();
                 string version = zp.xWEF7();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });

@@ -110,7 +110,7 @@ namespace ExportTasks
 				// The time zone is loaded only once per exporter, even when both entry points run.
 				if (this.timeZoneId == -1)
 				{
-					this.timeZoneId = await this.session.KsvQaZ().__ncae9a6ca594206e1d7cf8452();
+					this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
 				}
 
 				if(settings.csg)
@@ -134,7 +134,7 @@ namespace ExportTasks
 		{
 			if (this.timeZoneId == -1)
 			{
-				this.timeZoneId = await this.session.KsvQaZ().__ncae9a6ca594206e1d7cf8452();
+				this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
 			}
 
 			ExportBatch batch = await GetVersionsAsync(session.__n75d6f53eed260574c386292f());
@@ -403,7 +403,7 @@ namespace ExportTasks
 			{
 				using (var lists = new Pelvera.SharePoint.Core.ListManagement.Lists(version))
 				{
-					lists.Url = string.Concat(session.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
+					lists.Url = string.Concat(session.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
 
 					#region "-- Get File Version From Server --"
 					if(session.xmaZdZ() != null)
@@ -532,13 +532,13 @@ namespace ExportTasks
 				}
 
 				#region "-- Conversion FileModified Time To UTC Time --"
-				TimeZoneInfo timeZone = await session.xmaZdZ().KsvQaZ().b3xyB();
+				TimeZoneInfo timeZone = await session.xmaZdZ().GetWeb().b3xyB();
 
 				// Falls back to a system zone whose display name equals the site's zone name,
 				// ignoring case. With no match the date is written unconverted.
 				if (timeZone == null)
 				{
-					string timeZoneName = await session.xmaZdZ().KsvQaZ().nhBibZ();
+					string timeZoneName = await session.xmaZdZ().GetWeb().nhBibZ();
 					System.Collections.ObjectModel.ReadOnlyCollection<TimeZoneInfo> systemTimeZones = TimeZoneInfo.GetSystemTimeZones();
 					if (!string.IsNullOrWhiteSpace(timeZoneName))
 					{
@@ -634,10 +634,10 @@ namespace ExportTasks
 								{
 									if (fieldVersion.Attributes[fieldAttribute] != null)
 									{
-										var timeZone = await session.xmaZdZ().KsvQaZ().b3xyB();
+										var timeZone = await session.xmaZdZ().GetWeb().b3xyB();
 
 										#region "-- Conversion FileModified Time To UTC Time --"
-										var timeZoneName = await session.xmaZdZ().KsvQaZ().nhBibZ();
+										var timeZoneName = await session.xmaZdZ().GetWeb().nhBibZ();
 
 										record.FolderName = MetadataResolver.Create(fieldKey, fieldVersion.Attributes[fieldAttribute].Value, timeZoneId, timeZone,
 											timeZoneName, exporter.IdByTitle, exporter.ItemsById, exportTask.LogId).Resolve();

@@ -251,7 +251,7 @@ namespace Pelvera.XPlica.Exporting
         // lookup and the hashed user service of the renamed copy: MetadataImporter.MigrateContent reads the server name through it).
         public static SPWeb getCSGroupManager(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb getSourceToDestinationUserIDandEmail(this IXPlicaList list) => list.List.ParentWeb;
-        public static SPWeb KsvQaZ(this IXPlicaList list) => list.List.ParentWeb;
+        public static SPWeb GetWeb(this IXPlicaList list) => list.List.ParentWeb;
 
         /// <summary>The kind of source the list is: 1, a SharePoint list (the run's lists always are; .PersistSystemData checks attachment names then).</summary>
         public static int GetSiteType(this IXPlicaList list) => 1;

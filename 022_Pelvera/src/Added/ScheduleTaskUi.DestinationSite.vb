@@ -500,7 +500,7 @@ End Class
 Friend Module DestinationSiteListMembers
 
     <System.Runtime.CompilerServices.Extension()>
-    Public Function KsvQaZ(ByVal list As RemoteListItem) As SPWeb
+    Public Function GetWeb(ByVal list As RemoteListItem) As SPWeb
         Return list.List.ParentWeb
     End Function
 

@@ -729,9 +729,9 @@ Public Class DestinationSitePage
                 ' opens.
                 If Me.objectType = RemoteObjectType.List Or Me.objectType = RemoteObjectType.DocumentLibrary Then
                     If Not wizardState.dwW4sZH0tA0Z1ky573 Is Nothing Then
-                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(wizardState.dwW4sZH0tA0Z1ky573.KsvQaZ(), wizardState.dwW4sZH0tA0Z1ky573, Me.settings, Me.Navigator, Me.credentials)
+                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(wizardState.dwW4sZH0tA0Z1ky573.GetWeb(), wizardState.dwW4sZH0tA0Z1ky573, Me.settings, Me.Navigator, Me.credentials)
                     Else
-                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(Me.selectedList.KsvQaZ(), Me.selectedList, Me.settings, Me.Navigator, Me.credentials)
+                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(Me.selectedList.GetWeb(), Me.selectedList, Me.settings, Me.Navigator, Me.credentials)
                     End If
                 End If
             Catch innerEx As Exception

@@ -706,7 +706,7 @@ namespace ListUpdaterEngine
 					}
 					// Attribute-kind toggling around the write means an explicit value is stored
 					// as Unspecified and a rule date as Utc; gr is always left in Utc.
-					if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
 						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
@@ -884,7 +884,7 @@ namespace ListUpdaterEngine
 							hl = true;
 						}
 					}
-					if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
 						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute2 = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)

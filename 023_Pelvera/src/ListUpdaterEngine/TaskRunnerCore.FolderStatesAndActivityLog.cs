@@ -127,9 +127,9 @@ namespace ListUpdaterEngine
             }
             else
             {
-                // The direct path runs only when this check on the source's KsvQaZ() object
+                // The direct path runs only when this check on the source's GetWeb() object
                 // returns true.
-                if (exportSource.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                if (exportSource.GetWeb().__n3bb7b983834f2523ff7a01f9())
                 {
                     this.UpdateFolderItemMetadata(exportSource);
                 }
@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
                     {
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
-                        ClientContext folderClientContext = exportSource.KsvQaZ().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.KsvQaZ().__n35486bd99d56c30be7b46863());
+                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().__n35486bd99d56c30be7b46863());
                         string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
                         // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.
@@ -1045,7 +1045,7 @@ namespace ListUpdaterEngine
                         // set only in this branch.
                         if (_exportFile.Equals(gr.TsD6oZ()))        // sharepoint model
                         {
-                            jo = this.gr.KsvQaZ().__n35486bd99d56c30be7b46863();
+                            jo = this.gr.GetWeb().__n35486bd99d56c30be7b46863();
                             jp = this.gr.BYp5WZ();
                             jn = this.gr.__nb51a80b70327edd44be69cbd().ToString();
                         }

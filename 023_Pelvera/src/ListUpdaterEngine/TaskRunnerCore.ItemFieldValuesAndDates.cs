@@ -257,7 +257,7 @@ namespace ListUpdaterEngine
                                                 }
                                             }
                                         }
-                                        lookupResult = gr.KsvQaZ().__nd32e3d5cfe2500e731783c59(mappedName, UserIDQueryType.UserName, ref userId);
+                                        lookupResult = gr.GetWeb().__nd32e3d5cfe2500e731783c59(mappedName, UserIDQueryType.UserName, ref userId);
                                         // The domain fallback runs when the lookup still returns
                                         // the initial acc value or returns aeg. Otherwise the
                                         // user-mapped or raw name is kept.
@@ -507,9 +507,9 @@ namespace ListUpdaterEngine
 
                     }
 
-                    // The date is written only when this check on the item's KsvQaZ passes. Errors
+                    // The date is written only when this check on the item's GetWeb passes. Errors
                     // and flags set above are recorded either way.
-                    if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
                         // Equality with DateTime.MinValue is what picks the branch. When l1yHZ
@@ -675,7 +675,7 @@ namespace ListUpdaterEngine
 
                     }
 
-                    if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.Р());
                         // hq equal to MinValue writes the computed hp with Unspecified kind.

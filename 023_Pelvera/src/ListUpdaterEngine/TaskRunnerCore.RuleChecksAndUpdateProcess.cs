@@ -840,7 +840,7 @@ namespace ListUpdaterEngine
                             // folder path.
                             if (string.Equals(gr.__n3a21fcf66279c01ec0056d00(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                tmpFileDirectory = gk.Substring(gr.KsvQaZ().__n35486bd99d56c30be7b46863().Length);
+                                tmpFileDirectory = gk.Substring(gr.GetWeb().__n35486bd99d56c30be7b46863().Length);
                             }
                             else
                             {

@@ -601,7 +601,7 @@ namespace ListUpdaterEngine
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
 				// or when the list's version family is RealTime and cz is set. When itg8QZ is
 				// empty on entry, cz may be null.
-				if (this.itg8QZ == "" || item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
+				if (this.itg8QZ == "" || item.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
 				{
 					switch (this.gl.Metadata.FileContentApprovalStatus)
 					{
@@ -701,8 +701,8 @@ namespace ListUpdaterEngine
 						this.qsvqbZ = true;
 					}
 					// The status and comment are written to the item only when the item's list
-					// passes the KsvQaZ check and a status option is selected.
-					if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
+					// passes the GetWeb check and a status option is selected.
+					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
 						item.__n0dbb4f2970696647f5a04bd4(a.y.Υ(), this.eo.ToString());
 						item.__n0dbb4f2970696647f5a04bd4(a.y.Λ(), this.ep);

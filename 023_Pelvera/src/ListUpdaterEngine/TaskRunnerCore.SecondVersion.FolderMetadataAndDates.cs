@@ -784,7 +784,7 @@ namespace ListUpdaterEngine
                     }
                     // When dn is MinValue the created value is written as Unspecified and the kind
                     // is then reset to Utc. A field value is written as Utc.
-                    if ((e.KsvQaZ().__n3bb7b983834f2523ff7a01f9() == true))
+                    if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
@@ -945,7 +945,7 @@ namespace ListUpdaterEngine
                             this.dh = true;
                         }
                     }
-                    if ((e.KsvQaZ().__n3bb7b983834f2523ff7a01f9() == true))
+                    if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))

@@ -38,7 +38,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.eKgRG = this.gl.Metadata.FileCreatedBy;
-                            this.dv = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             // The resolver's result is converted to an integer, and any value of
                             // zero or less counts as "user not found".
                             createdById = System.Convert.ToInt32(this.dv);
@@ -65,7 +65,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(createdByError))
                                 {
-                                    this.dv = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                    this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                     createdById = System.Convert.ToInt32(this.dv);
                                     if (createdById <= 0)
                                     {
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine
                         // steps are skipped.
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileCreatedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dv = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             createdById = System.Convert.ToInt32(this.dv);
                             if (createdById <= 0)
                             {
@@ -132,7 +132,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dv = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -180,7 +180,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dv = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -203,10 +203,10 @@ namespace ListUpdaterEngine
                             this.rEG4R = true;
                         }
                     }
-                    // The field is written only when the item reports the check from KsvQaZ as
+                    // The field is written only when the item reports the check from GetWeb as
                     // true. The write happens even when an error is pending, provided the id is
                     // positive.
-                    if (itemUpdate.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 authorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.dx = this.gl.Metadata.FileModifiedBy;
-                            this.dw = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -263,7 +263,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(modifiedByError))
                                 {
-                                    this.dw = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                    this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                     modifiedById = System.Convert.ToInt32(this.dw);
                                     if (modifiedById <= 0)
                                     {
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileModifiedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dw = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -330,7 +330,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dw = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -369,7 +369,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dw = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -390,7 +390,7 @@ namespace ListUpdaterEngine
                             this.di = true;
                         }
                     }
-                    if (itemUpdate.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 editorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
                         // As for the author field, the editor is written only for a strictly

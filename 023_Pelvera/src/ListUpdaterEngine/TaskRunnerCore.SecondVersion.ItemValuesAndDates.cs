@@ -234,7 +234,7 @@ namespace ListUpdaterEngine
                                         // The resolved name is checked against the site. The afd
                                         // and ajh results lead to a retry through the domain
                                         // mapping.
-                                        lookupResult = gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
+                                        lookupResult = gp.GetWeb().__nd32e3d5cfe2500e731783c59(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
                                         if (lookupResult == a.y.afd() || lookupResult == a.y.ajh())
                                         {
                                             // This overwrites da with the domain template. Later
@@ -509,7 +509,7 @@ namespace ListUpdaterEngine
                             dg = true;
                         }
                     }
-                    if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         createdField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
                         // A MinValue l1yHZ means no source date was read. YU5yFZ is written with
@@ -681,7 +681,7 @@ namespace ListUpdaterEngine
                             dh = true;
                         }
                     }
-                    if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         modifiedField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
                         // Unlike l1yHZ, dm is never reset at the start of this method. A value

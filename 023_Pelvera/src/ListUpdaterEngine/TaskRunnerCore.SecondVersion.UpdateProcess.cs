@@ -618,7 +618,7 @@ namespace ListUpdaterEngine
                                 // This assumes the path starts with that prefix.
                                 if (string.Equals(gp.__n3a21fcf66279c01ec0056d00(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    folderUrl = gi.Substring(gp.KsvQaZ().__n35486bd99d56c30be7b46863().Length);
+                                    folderUrl = gi.Substring(gp.GetWeb().__n35486bd99d56c30be7b46863().Length);
                                 }
                                 else
                                 {

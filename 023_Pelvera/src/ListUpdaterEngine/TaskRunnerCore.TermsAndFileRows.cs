@@ -867,7 +867,7 @@ namespace ListUpdaterEngine
 
 				// The status is resolved here when na returned nothing. On SharePoint Online with
 				// a mapping it is always resolved here, even when na returned text.
-				if (itg8QZ == "" || (spFile.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
+				if (itg8QZ == "" || (spFile.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
 				{
 					switch (gn.Metadata.FileContentApprovalStatus)
 					{
@@ -969,7 +969,7 @@ namespace ListUpdaterEngine
 
 					// Status and comment fields are written only when the library's check passes
 					// and the status is not Draft.
-					if (spFile.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
 						spFile.__n0dbb4f2970696647f5a04bd4(b.y.к(), iu.ToString());
 						spFile.__n0dbb4f2970696647f5a04bd4(b.y.в(), iv);

@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
 
             // The chain reads the item's site version family. On SharePoint Online with a dv, the
             // status is resolved again even when jw already reported an error.
-            bool isOnline = item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
+            bool isOnline = item.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
             if (itg8QZ == "" || (isOnline && dv != null))
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
@@ -427,7 +427,7 @@ namespace ListUpdaterEngine
                 // The status and comment are written as item fields only when this check on the
                 // item passes and the status is explicit. A Default status leaves the fields
                 // untouched.
-                if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
                     item.__n0dbb4f2970696647f5a04bd4(u.τ(), ff.ToString());
                     item.__n0dbb4f2970696647f5a04bd4(u.μ(), fg);

@@ -771,7 +771,7 @@ namespace ListUpdaterEngine
                         // instead of from item values.
                         if (sitem.Equals(fq.__n146b601a6eddf6b8feebfbba()))
                         {
-                            he = fq.KsvQaZ().__n35486bd99d56c30be7b46863();
+                            he = fq.GetWeb().__n35486bd99d56c30be7b46863();
                             hf = fq.BYp5WZ();
                             hd = fq.__nb51a80b70327edd44be69cbd().ToString();
                         }
@@ -877,7 +877,7 @@ namespace ListUpdaterEngine
                 if ((e != null) && (e.awe.Keys.Count > 0))
                 {
                     listWebService = new Pelvera.DocKIT.AllList.Updating.ListManagement.Lists();
-                    listWebService.Url = e.avz.KsvQaZ().__n35486bd99d56c30be7b46863() + u.vt();
+                    listWebService.Url = e.avz.GetWeb().__n35486bd99d56c30be7b46863() + u.vt();
                     listWebService.Credentials = cred;
 
                     xDoc = new System.Xml.XmlDocument();

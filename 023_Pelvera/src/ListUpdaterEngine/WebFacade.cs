@@ -288,7 +288,7 @@ namespace ListUpdaterEngine
 
                         // The override values are written only for folders, and never when the
                         // status is being reset.
-                        if (Item.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && _MdRule.Metadata.FolderContentApprovalStatus != ContentApprovalStatusOptions.ResetStatus)
+                        if (Item.GetWeb().__n3bb7b983834f2523ff7a01f9() && _MdRule.Metadata.FolderContentApprovalStatus != ContentApprovalStatusOptions.ResetStatus)
                         {
                             if (isFolder)
                             {
@@ -1030,7 +1030,7 @@ namespace ListUpdaterEngine
                 _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
                 UpdateColumnNames(File);
 
-                if (_dockitListManagement.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
+                if (_dockitListManagement.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
                 {
                     libraryItem = GetMetadataUpdateDetails(File);
 

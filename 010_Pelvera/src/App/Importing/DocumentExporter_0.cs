@@ -170,7 +170,7 @@ namespace App.Importing
 									{
 										// The extra call on the target runs only when the request
 										// manager's level, cast to int, is at least 2.
-										if ((int) spIdentity.KsvQaZ().RequestManager.xFLKoZ() >= 2)
+										if ((int) spIdentity.GetWeb().RequestManager.xFLKoZ() >= 2)
 										{
 											spTargetItem.__nbcc0a91c7bd58cc4d081c7cc();
 										}

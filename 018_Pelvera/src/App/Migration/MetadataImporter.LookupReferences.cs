@@ -352,7 +352,7 @@ namespace App.Migration
                 {
                     // The upload call used depends on the version family of the list's site. SPV15
                     // sites use the overload without SInaxZ.
-                    if (ControlFlowList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                    if (ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
                     {
                         wfXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(_wfUploadStream, "", false, true);
                     }
@@ -433,7 +433,7 @@ namespace App.Migration
                     Stream wfConfigUploadStream = st(SourceWfDetails, SrcWfName, _xmlStream);
                     try
                     {
-                        if (ControlFlowList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                        if (ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
                         {
                             wfConfigXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(wfConfigUploadStream, "", false, true);
                         }
@@ -481,7 +481,7 @@ namespace App.Migration
             try
             {
                 // Families above SPV15 use the plain download call, with no size check.
-                if ((int)ControlFlowList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                if ((int)ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
                 {
                     strm = xpFile.__n0f3305955420f1db4e7d83b2();
                 }

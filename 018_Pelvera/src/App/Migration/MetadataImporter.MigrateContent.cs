@@ -59,7 +59,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             N5FvlZ = string.Empty;
                             skipItem = false;
@@ -75,11 +75,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     finally
                     {
@@ -125,7 +125,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the folder still
                         // migrates.
-                        if (FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             N5FvlZ = string.Empty;
                             skipFolder = false;
@@ -140,11 +140,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     finally
                     {
@@ -186,7 +186,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             N5FvlZ = string.Empty;
                             skipItem = false;
@@ -201,11 +201,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     finally
                     {

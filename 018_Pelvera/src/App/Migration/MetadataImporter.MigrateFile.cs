@@ -77,7 +77,7 @@ namespace App.Migration
                         // more attempt is made through the proxy protocol layer further down.
                         try
                         {
-                            if (FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2();
                             else if (useStream)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2(Strings.ү(), Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Direct);
@@ -117,7 +117,7 @@ namespace App.Migration
                         // is.
                         if (!int.TryParse(listItem.PFGFDZ(), out parsedLevel))
                         {
-                            itemLevel = FieldMappingSource.KsvQaZ().__nd32e3d5cfe2500e731783c59(listItem.PFGFDZ(), Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref userName);
+                            itemLevel = FieldMappingSource.GetWeb().__nd32e3d5cfe2500e731783c59(listItem.PFGFDZ(), Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref userName);
                         }
                         else
                         {
@@ -133,7 +133,7 @@ namespace App.Migration
                         {
                             // Unlike the document branch, a list item on SharePoint 2010 or later
                             // always takes the stream path, whatever its size.
-                            if (useStream || FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (useStream || FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = listItem.__n0f3305955420f1db4e7d83b2();
                             else
                                 response = listItem.wIdKN();
@@ -301,7 +301,7 @@ namespace App.Migration
                 // This path runs only for published items when the request-manager level is above
                 // 1. The page is created or updated through CSOM as a wiki page instead of
                 // uploading stream content, and only the cgq field value is copied over.
-                if ((int)SiteSettings.KsvQaZ().RequestManager.xFLKoZ() > 1 && isPublished != false)
+                if ((int)SiteSettings.GetWeb().RequestManager.xFLKoZ() > 1 && isPublished != false)
                 {
                     if (FinishItemExport(targetFile, sourceUrl, 1) && TryPrepareFile(targetFile, 1))
                     {
@@ -315,7 +315,7 @@ namespace App.Migration
                             documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
                             fieldValue = documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
 
-                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.KsvQaZ().__n35486bd99d56c30be7b46863()))
+                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().__n35486bd99d56c30be7b46863()))
                         {
                             Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.__n75d6f53eed260574c386292f());
                             context.Load(list);
@@ -433,7 +433,7 @@ namespace App.Migration
                 if (succeeded && gn && targetFile.__ncaf97de34d89f8a7e0b0c006())
                 {
                     if (SiteSettings.__nc70b9b68fafe49b265fd7b7b() == 117 && targetFile.RpBinZ().EndsWith(Strings.cmn(), System.StringComparison.InvariantCultureIgnoreCase))
-                        SiteSettings.KsvQaZ().VnG6EZ(targetFile.__na125081a0ea7a5c88b26f709());
+                        SiteSettings.GetWeb().VnG6EZ(targetFile.__na125081a0ea7a5c88b26f709());
 
                     // The ContainsKey guards let several versions of one item register alert and
                     // workflow mappings once, and the first registration is kept.
@@ -463,8 +463,8 @@ namespace App.Migration
                     // and k5DmO is set.
                     if (k5DmO && ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
-                        && (object)documentFile != null && (object)targetFile != null && documentFile.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
-                        && targetFile.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && (object)documentFile != null && (object)targetFile != null && documentFile.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && targetFile.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
                         && (object)documentFile.__n0e1977c003de40bf4804af25() != null && (object)targetFile.__n0e1977c003de40bf4804af25() != null
                         && jv != null && !jv.ContainsKey(targetFile.__n0e1977c003de40bf4804af25()))
                     {
@@ -474,7 +474,7 @@ namespace App.Migration
                     }
 
                     if ((object)documentFile != null)
-                        v93rl(FieldMappingSource.KsvQaZ(), SiteSettings.KsvQaZ(),
+                        v93rl(FieldMappingSource.GetWeb(), SiteSettings.GetWeb(),
                             documentFile.__na125081a0ea7a5c88b26f709(), targetFile.__na125081a0ea7a5c88b26f709());
 
                     if (ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
@@ -549,17 +549,17 @@ namespace App.Migration
                                             System.Linq.Enumerable.Cast<MigrationGroup>(Dji7UZ);
                                         System.Collections.Generic.IEnumerable<MigrationGroup> siteMatches =
                                             System.Linq.Enumerable.Where<MigrationGroup>(siteGroups,
-                                                group => string.Equals(group.dwk, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
-                                                    && string.Equals(group.dwl, SiteSettings.KsvQaZ().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                group => string.Equals(group.dwk, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                    && string.Equals(group.dwl, SiteSettings.GetWeb().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
                                             );
                                         if (System.Linq.Enumerable.Count<MigrationGroup>(siteMatches) == 0)
                                         {
                                             MigrationGroup siteGroup = new MigrationGroup();
-                                            siteGroup.dwm = FieldMappingSource.KsvQaZ();
-                                            siteGroup.sk8iJZ = SiteSettings.KsvQaZ();
+                                            siteGroup.dwm = FieldMappingSource.GetWeb();
+                                            siteGroup.sk8iJZ = SiteSettings.GetWeb();
 
-                                            siteGroup.dwk = FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863();
-                                            siteGroup.dwl = SiteSettings.KsvQaZ().__n35486bd99d56c30be7b46863();
+                                            siteGroup.dwk = FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863();
+                                            siteGroup.dwl = SiteSettings.GetWeb().__n35486bd99d56c30be7b46863();
                                             Dji7UZ.Add(siteGroup);
                                         }
                                     }
@@ -579,7 +579,7 @@ namespace App.Migration
                                     System.String localPath =
                                         string.Empty;
                                     System.Uri siteUri =
-                                        new System.Uri(FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863());
+                                        new System.Uri(FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863());
                                     localPath = siteUri.LocalPath;
 
                                     // A root site has an empty local path, so the Strings.bme
@@ -630,14 +630,14 @@ namespace App.Migration
                     }
 
                     if (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
+                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
                         MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.__n35486bd99d56c30be7b46863(), targetFile.__na125081a0ea7a5c88b26f709(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
 
 
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         // A pending operation built while this item ran is queued once and kc is
                         // cleared. Every queued operation is then reported again through oJu9V.
@@ -691,7 +691,7 @@ namespace App.Migration
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         PendingOperation pendingOperation =
                             new PendingOperation(ea, XdTeeZ, ZV65k, eh, defaultApprovalState, eg, kc,

@@ -1034,7 +1034,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = this.owner.hw.FileOptions.AlternateFileName;
 
                         tagToReplace = tagToReplace.Replace("$UniqueId", sourceAttachmentInstance.xmaZdZ().BYp5WZ());
-                        tagToReplace = tagToReplace.Replace("$ParentItemId", sourceAttachmentInstance.KsvQaZ().BYp5WZ());
+                        tagToReplace = tagToReplace.Replace("$ParentItemId", sourceAttachmentInstance.GetWeb().BYp5WZ());
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
                         tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.__n0fc594b1c5bd7c30c6eac959().ToString(bg.aby()));

@@ -717,7 +717,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // Version metadata is only written when the server version code is 1 or
                         // above.
-                        if (hw.Metadata.CreateMetadataFile && (int)item.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
+                        if (hw.Metadata.CreateMetadataFile && (int)item.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
                         {
                             
                             // Versions are skipped for LatestVersion and for list template code
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // When no version history is walked, only SP2013 sources write a
                                 // row here.
-                                if ( item.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
+                                if ( item.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
                                 {
                                    rb();
                                  pq(E1WXf, ku, 1, 1, 0, 0);   
@@ -1135,7 +1135,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 if (isWritten)
                                 {
-                                    if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
+                                    if ((int)drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
                                     {
                                         lc = jc.ToString();
 

@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
-                        bg.aen(), bg.aph(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                        bg.aen(), bg.aph(), new object[] { ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
                 }
             }
             finally
@@ -295,7 +295,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
-                        bg.aen(), bg.api(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                        bg.aen(), bg.api(), new object[] { ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
 
                 }
             }

@@ -175,7 +175,7 @@ namespace Pelvera.SPListX.Exporting
 				{
 					strValue = hc.FileOptions.AttachmentFolderName;
 					strValue = strValue.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
-					strValue = strValue.Replace(be.arm(), item.xmaZdZ().KsvQaZ().BYp5WZ());
+					strValue = strValue.Replace(be.arm(), item.xmaZdZ().GetWeb().BYp5WZ());
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.bbb(), item.__n75d6f53eed260574c386292f().ToString());

@@ -548,13 +548,13 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 // SharePoint 2007 sites ignore the filter unless the list template is 101, so the
                 // request is sent unfiltered.
-                if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
                     clImz = string.Empty;
                     hi = false;
                 }
                 try {
                     try {
-                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apl(), ex.Message);
@@ -590,18 +590,18 @@ namespace Pelvera.SPListX.Exporting {
                     } else {
                         clImz = bg.abj();
                     }
-                    if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                    if (drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
                         clImz = string.Empty;
                         hi = false;
                     }
                     try {
                         try {
-                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                             hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         }
                     } finally {
                         rootItemRequest = null;
@@ -640,18 +640,18 @@ namespace Pelvera.SPListX.Exporting {
                 } else {
                     clImz = bg.aed();
                 }
-                if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
                     clImz = string.Empty;
                     hh = false;
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     } catch (System.Exception ex) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     }
                 } finally {
                     folderRequest = null;

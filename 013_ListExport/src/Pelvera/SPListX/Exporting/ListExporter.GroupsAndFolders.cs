@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    itemRequest = new ListExporter.j(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    itemRequest = new ListExporter.j(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
@@ -646,16 +646,16 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    alternateItemRequest = new ListExporter.n(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    alternateItemRequest = new ListExporter.n(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                             }
                             finally
@@ -691,16 +691,16 @@ namespace Pelvera.SPListX.Exporting
                         {
                             try
                             {
-                                folderRequest = new ListExporter.k(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
+                                folderRequest = new ListExporter.k(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
                                 fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                         }
                         finally
@@ -716,7 +716,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             finally
@@ -733,7 +733,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             return true;

@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
 						if (secondUser.Contains(bg.awd()))
 						{
 							string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(secondUser);
-							secondUser = drDtpZ.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+							secondUser = drDtpZ.GetWeb().ZGeodZ(loginName, UserNameQueryType.FullName);
 						}
 					}
 					if (values.ContainsKey(bg.М()))
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
 						if (firstUser.Contains(bg.awd()))
 						{
 							string loginName2 = __n39ffb7a14bf91d51421f087a.C5vhlZ(firstUser);
-							firstUser = drDtpZ.KsvQaZ().ZGeodZ(loginName2, UserNameQueryType.FullName);
+							firstUser = drDtpZ.GetWeb().ZGeodZ(loginName2, UserNameQueryType.FullName);
 						}
 					}
 				}
@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
 								// value parses in the site culture. The sign of b3xyB() picks the
 								// direction. A negative value moves the date forward a day, a
 								// positive one moves it back, and zero leaves it unchanged.
-								if (context.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
+								if (context.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
 								{
 									try
 									{
@@ -409,7 +409,7 @@ namespace Pelvera.SPListX.Exporting
 									if (obj.ToString().Contains(bg.awd()))
 									{
 										string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(obj.ToString());
-										column.wu = drDtpZ.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+										column.wu = drDtpZ.GetWeb().ZGeodZ(loginName, UserNameQueryType.FullName);
 									}
 								}
 								catch (Exception ex3)

@@ -780,7 +780,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.PermissionOptions.ExportSitePermissions)
                     {
                         {
-                            A8vZiZ.hEjtvZ(ic, list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                            A8vZiZ.hEjtvZ(ic, list.GetWeb().__n35486bd99d56c30be7b46863().ToString());
                             A8vZiZ.hEjtvZ(ie, ia);
                             A8vZiZ.hEjtvZ(id, qa(true, false, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)

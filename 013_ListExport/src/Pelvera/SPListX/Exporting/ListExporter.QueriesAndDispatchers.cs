@@ -198,7 +198,7 @@ namespace Pelvera.SPListX.Exporting
                 // either of them.
                 tx = runnerCore;
                 drDtpZ = sourceList;
-                ppyWz = drDtpZ.KsvQaZ();
+                ppyWz = drDtpZ.GetWeb();
                 tw = destinationUrl;
                 PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
 
@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
                         // From 2 up, it is built from several result values, including an integer
                         // that is parsed with the invariant culture.
                         if (
-                            (int)drDtpZ.KsvQaZ()
+                            (int)drDtpZ.GetWeb()
                                   .__nb51a80b70327edd44be69cbd()
                                   .__n1c94c7bc37d47bde89cffede()
                             < 2

@@ -229,7 +229,7 @@ namespace Pelvera.SPListX.Exporting
            {
                if (this.fz.PermissionOptions.ExportSitePermissions)
                {
-                   this.A8vZiZ.hEjtvZ(this.ge, p_list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                   this.A8vZiZ.hEjtvZ(this.ge, p_list.GetWeb().__n35486bd99d56c30be7b46863().ToString());
                    this.A8vZiZ.hEjtvZ(this.gg, this.gc);
                    this.A8vZiZ.hEjtvZ(this.gf, this.kv(true, false, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)

@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // On an SP2007 site the rule query is dropped unless the drDtpZ type
                             // value is 101, so every item is requested unfiltered.
-                            if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            if (drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                                 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                itemsRequest = new ListCollector<t>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                itemsRequest = new ListCollector<t>(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
@@ -692,7 +692,7 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = be.ajz();
                             }
 
-                            if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            if (drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                                 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                userItemsRequest = new ListCollector<p>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                userItemsRequest = new ListCollector<p>(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
@@ -708,11 +708,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             finally
                             {
@@ -767,7 +767,7 @@ namespace Pelvera.SPListX.Exporting
                             clImz = be.ajl();
                         }
 
-                        if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                        if (drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                             && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             clImz = String.Empty;
@@ -775,17 +775,17 @@ namespace Pelvera.SPListX.Exporting
                         }
                         try
                         {
-                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                 drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
                             hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         finally
                         {
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
             finally
@@ -826,7 +826,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
 

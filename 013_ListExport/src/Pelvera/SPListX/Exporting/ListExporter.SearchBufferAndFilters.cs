@@ -888,25 +888,25 @@ namespace Pelvera.SPListX.Exporting
                                             if (remoteObjectType == RemoteObjectType.RecycleBin)
                                             {
                                                 drDtpZ = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                ppyWz = drDtpZ.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
                                                 __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
                                                 drDtpZ = folder.xmaZdZ();
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                ppyWz = drDtpZ.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
                                                 __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a file = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
                                                 drDtpZ = file.xmaZdZ();
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                ppyWz = drDtpZ.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
                                                 __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
                                                 drDtpZ = documentSetVersion.xmaZdZ();
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                ppyWz = drDtpZ.GetWeb();
                                             }
 
                                             // drDtpZ is null here when the object type is none of
@@ -959,7 +959,7 @@ namespace Pelvera.SPListX.Exporting
                                     iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
                                     b.x.jYmgP = drDtpZ.b3xyB();
                                     b.x.baf = drDtpZ.__n44743630dc4ac83e8f128480();
-                                    b.x.bae = drDtpZ.KsvQaZ();
+                                    b.x.bae = drDtpZ.GetWeb();
                                     if (jk(filterParam) == ProcessState.Break)
                                     {
                                         break;
@@ -1063,7 +1063,7 @@ namespace Pelvera.SPListX.Exporting
                         __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.xmaZdZ().BYp5WZ());
-                        eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.KsvQaZ().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), documentSetVersion.__na9ab47c819acd40444456dc7());
                         // The timestamp is taken at the time this method is called, not at the
@@ -1077,7 +1077,7 @@ namespace Pelvera.SPListX.Exporting
                         __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), folder.xmaZdZ().BYp5WZ());
-                        eventTitle = eventTitle.Replace(b.ar.aeb(), folder.KsvQaZ().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), folder.__na9ab47c819acd40444456dc7());
                         eventTitle = eventTitle.Replace(b.ar.adw(), System.DateTime.Now.ToString(b.ar.adx()));

@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
-                    object remoteObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object remoteObject = drDtpZ.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(drDtpZ))
                         {
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
                     // up here by URL.
                     if (objectType == default(RemoteObjectType))
                     {
-                        remoteObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        remoteObject = drDtpZ.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     }
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
                         KSsPu = web.__na125081a0ea7a5c88b26f709();
                         if (nv(drDtpZ))
                         {
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -475,7 +475,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(drDtpZ))
                         {
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {

@@ -71,7 +71,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
 
                     RemoteObjectType objectType = (RemoteObjectType)0;
-                    object requestObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object requestObject = drDtpZ.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
@@ -115,7 +115,7 @@ namespace Pelvera.SPListX.Exporting
                             // character after it. With a prefix of length 20, the relative path
                             // starts at index 21. When KSsPu is no longer than the prefix, the
                             // relative path is empty.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)),
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -151,7 +151,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (lo(drDtpZ))
                         {
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1),
+                            sHOnLZ(KSsPu.Substring(drDtpZ.GetWeb().__n35486bd99d56c30be7b46863().Length + 1),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }

@@ -176,7 +176,7 @@ namespace Pelvera.SPListX.Exporting
 						td.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
 						// Get spListItem
-						if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
 						{
 							listItem = drDtpZ.FFk8VZ(itemResult.yOvfbZ());
 						}
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
 				
 				td = runnerCore;
 				drDtpZ = sourceList;
-				ppyWz = drDtpZ.KsvQaZ();
+				ppyWz = drDtpZ.GetWeb();
 				G5yZ2 = destinationUrl;
 				QhSTl = parentENodePath;
 
@@ -552,7 +552,7 @@ namespace Pelvera.SPListX.Exporting
 					try
 					{
 						// Get spFolderItem
-						if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)drDtpZ.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
 						{
 							foldeListItemr = drDtpZ.Ifpm9(itemResult.yOvfbZ());
 						}

@@ -71,7 +71,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             // Earlier versions are walked only when the setting is not
                             // LatestVersion and the value read from s_list through this chain is
                             // at least 1.
-                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1) {
+                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1) {
                                 using (r61hVZ.pFFjOZ versions = s_list.SLiTX()) {
                                     // Worked example for LastNVersions: with 10 versions and
                                     // VersionNRange 3, startindex becomes 10 - 3 + 1 = 8. The loop
@@ -481,9 +481,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string sQuery = string.Empty;
             try {
                 if (sMigrationSettings.ItemOptions.SpecificReferenceOption == Pelvera.XPlica.Exporting.Model.SpecificReferenceOption.ThisSite) {
-                    if (string.Equals(sSourceList.KsvQaZ().__n35486bd99d56c30be7b46863(), sMigrationSettings.ItemOptions.siteUrl)) {
+                    if (string.Equals(sSourceList.GetWeb().__n35486bd99d56c30be7b46863(), sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
-                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.KsvQaZ().__n35486bd99d56c30be7b46863().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
+                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.GetWeb().__n35486bd99d56c30be7b46863().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
                     } else {
                         sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ;
@@ -534,7 +534,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.KsvQaZ().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
@@ -589,7 +589,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.KsvQaZ().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
@@ -793,12 +793,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 spfilead = sTargetList.r0cFN(s_designated_path, nonascii_char_path);
                 if (sTargetList.__n7fdda53cd8d6e63ad811fd09()) {
-                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.KsvQaZ().__n35486bd99d56c30be7b46863(), spfilead.__na125081a0ea7a5c88b26f709());
+                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().__n35486bd99d56c30be7b46863(), spfilead.__na125081a0ea7a5c88b26f709());
                     if (!string.IsNullOrEmpty(ssite_url)) {
                         // The site URL plus one character is cut off to make the folder relative.
                         // Example: with a 20-character site URL, the relative part starts at index
                         // 21. This assumes the routed URL starts with the site URL.
-                        srelative_url = ssite_url.Substring(sTargetList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1);
+                        srelative_url = ssite_url.Substring(sTargetList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1);
                         dest_path = srelative_url + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + s_designated_path;
                     }
                 }
