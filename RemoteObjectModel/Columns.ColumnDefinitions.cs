@@ -90,7 +90,7 @@ namespace __n9571a7e38acef1757c493517
             }
             foreach (ColumnDefinition column in this)
             {
-                if (string.Equals(column.ytPx1Z(), name, System.StringComparison.OrdinalIgnoreCase)) return column;
+                if (string.Equals(column.GetDisplayName(), name, System.StringComparison.OrdinalIgnoreCase)) return column;
             }
             return null;
         }

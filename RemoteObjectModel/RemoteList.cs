@@ -140,7 +140,7 @@ namespace __n9571a7e38acef1757c493517
             }
             foreach (__nd840af5e531319a76129f339 field in _fields)
             {
-                if (string.Equals(field.ytPx1Z(), name, StringComparison.OrdinalIgnoreCase))
+                if (string.Equals(field.GetDisplayName(), name, StringComparison.OrdinalIgnoreCase))
                 {
                     return field;
                 }
@@ -179,12 +179,6 @@ namespace __n9571a7e38acef1757c493517
         public string Type => _field.Type;
         public string InternalName => _field.InternalName;
         public string DisplayName => _field.DisplayName;
-
-        /// <summary>Display name.</summary>
-        public string ytPx1Z()
-        {
-            return _field.DisplayName;
-        }
 
         /// <summary>Name used in log entries.</summary>
         public string BYp5WZ()

@@ -584,7 +584,7 @@ namespace DocumentImport
 			public bool MatchesName(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
 			{
 				// Ordinal, case-sensitive comparison, unlike the title and name filters below.
-				return string.Equals(field.__ne4a280d20f0fb19bff4121a7, Column.ytPx1Z());
+				return string.Equals(field.__ne4a280d20f0fb19bff4121a7, Column.GetDisplayName());
 			}
 		}
 		

@@ -32,13 +32,13 @@ namespace ListExport
 						{
 							if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 							{
-								field.DisplayName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+								field.DisplayName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 							}
 						}
 						foreach (object obj in ((System.Collections.CollectionBase)this.drDtpZ.__nec6e1c77fb34b500939e1aa0()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
-							if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.GetInternalName()))
+							if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.GetInternalName()))
 							{
 								if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.Ү())
 								{
@@ -122,7 +122,7 @@ namespace ListExport
 							{
 								if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+									titleName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -133,7 +133,7 @@ namespace ListExport
 							foreach (object obj in ((System.Collections.CollectionBase)this.drDtpZ.__nec6e1c77fb34b500939e1aa0()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
-								if (string.Equals(column.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									found = true;
 									// On a type match the sub-rule takes the column's exact
@@ -142,7 +142,7 @@ namespace ListExport
 									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
-										subRules.DisplayName = column.ytPx1Z();
+										subRules.DisplayName = column.GetDisplayName();
 										subRules.InternalName = column.GetInternalName();
 										string relation = subRules.Relation;
 										string originalRule = rule.InternalRule;
@@ -437,7 +437,7 @@ namespace ListExport
 							{
 								if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+									titleName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -445,13 +445,13 @@ namespace ListExport
 							foreach (object obj in ((System.Collections.CollectionBase)this.drDtpZ.__nec6e1c77fb34b500939e1aa0()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
-								if (string.Equals(column.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									found = true;
 									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
-										subRules.DisplayName = column.ytPx1Z();
+										subRules.DisplayName = column.GetDisplayName();
 										subRules.InternalName = column.GetInternalName();
 										string relation = subRules.Relation;
 										string originalRule = rule.InternalRule;

@@ -704,7 +704,7 @@ namespace ListExport {
                     foreach (__n9571a7e38acef1757c493517.FieldMapping clmn in (CollectionBase)exportListContent.__nec6e1c77fb34b500939e1aa0()) {
                         folderPriority.Rows.Add(new object[] {
                                                     exportListContent.__na125081a0ea7a5c88b26f709(),
-                                                    clmn.ytPx1Z(),
+                                                    clmn.GetDisplayName(),
                                                     clmn.__nb0abfb095c5eae6afe17cf63()});
                     }
                     ExportLogger.GetLogger().WriteToLog(
@@ -718,7 +718,7 @@ namespace ListExport {
                             // A condition field is recorded only when no configured column matches
                             // its display name, ignoring case.
                             foreach (object eachObject in (CollectionBase)ExportConfig.__nec6e1c77fb34b500939e1aa0()) {
-                                if (string.Equals(((__n9571a7e38acef1757c493517.FieldMapping)eachObject).ytPx1Z(), eachField.DisplayName, StringComparison.InvariantCultureIgnoreCase)) {
+                                if (string.Equals(((__n9571a7e38acef1757c493517.FieldMapping)eachObject).GetDisplayName(), eachField.DisplayName, StringComparison.InvariantCultureIgnoreCase)) {
                                     typeFound = true;
                                 }
                             }

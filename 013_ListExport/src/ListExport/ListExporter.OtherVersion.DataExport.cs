@@ -449,7 +449,7 @@ namespace ListExport
                         {
                             string data = string.Empty;
 
-                            Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ProvisioningStatusColumn, ExportStrings.ReadingLatestVersion, field.ytPx1Z());
+                            Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ProvisioningStatusColumn, ExportStrings.ReadingLatestVersion, field.GetDisplayName());
 
                             data = field.rQfWqZ(rawItem as __n9571a7e38acef1757c493517.ExportJob);
 

@@ -36,7 +36,7 @@ namespace ListExport
                         try
                         {
                             string itemValue = string.Empty;
-                            Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bha(), mapping.ytPx1Z());
+                            Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bha(), mapping.GetDisplayName());
                             itemValue = mapping.rQfWqZ((ExportRequests.ListItem2)((object)listItem as __n9571a7e38acef1757c493517.ExportJob));
                             if (A8vZiZ.IsList)
                             {

@@ -777,7 +777,7 @@ namespace ListExport
                                 }
                                 xElement.InnerText = lstDateValues.TrimStart(';');
                             }
-                            dictFolderProps.Add(objMetaHeader.ytPx1Z(), xElement.InnerText);
+                            dictFolderProps.Add(objMetaHeader.GetDisplayName(), xElement.InnerText);
                         }
                         WriteItemExport(folderProperty.xmaZdZ(), folderProperty.TqrxlZ(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
                         dictFolderProps.Clear();

@@ -110,7 +110,7 @@ namespace ListExport
                     {
                         _PermissionTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 
-                                    objPermissionUnit.ytPx1Z(), 
+                                    objPermissionUnit.GetDisplayName(), 
                                     objPermissionUnit.__nb0abfb095c5eae6afe17cf63()
                         });
                     }
@@ -124,7 +124,7 @@ namespace ListExport
                             // current item's units, not those of the record being saved.
                             foreach (ColumnDefinition objPermissionUnit in _CurrentItem.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(objPermissionUnit.ytPx1Z(), fDisplayName.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(objPermissionUnit.GetDisplayName(), fDisplayName.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                     isPresent = true;
                             }
                             // Only missing fields are recorded, once per configured field. A

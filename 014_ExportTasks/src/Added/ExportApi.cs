@@ -251,10 +251,8 @@ namespace ExportApi
         public string GetFieldType() => Field.FieldType;
 
         // The names the metadata writers, resolvers and rules of the other versions read a column by (the same
-        // names as on the 013 remote model's columns): display name, type name, type kind, hidden,
-        // from the base type, choices, currency locale.
-        public string ytPx1Z() => Field.DisplayName;
-
+        // names as on the 013 remote model's columns): type name, type kind, hidden, from the base type,
+        // choices, currency locale.
         public string __n78998f793778bde12540f073() => Field.FieldType;
 
         public FieldType vSjSN() => (FieldType)Field.FieldTypeKind;

@@ -485,7 +485,7 @@ namespace ExportTasks
 					catch (Exception ex)
 					{
 						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.xmaZdZ().BYp5WZ(), column.ytPx1Z(), ex.Message);
+							StringTable.ReadText010(), session.xmaZdZ().BYp5WZ(), column.GetDisplayName(), ex.Message);
 					}
 
 					// Advanced for every file version; AddVersionFieldAsync decrements it when the
@@ -498,19 +498,19 @@ namespace ExportTasks
 			catch (SoapException ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.ytPx1Z(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(ex.Detail != null ? ex.Detail.OuterXml : string.Empty), ex.Message);
 			}
 			catch (Exception ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.ytPx1Z(), ex.Message);
+					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
 
 				if (ex.InnerException != null)
 				{
 					var innerException = ex.InnerException;
 					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.ytPx1Z(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(innerException?.Message ?? StringTable.ReadText014()));
 				}
 			}
@@ -744,7 +744,7 @@ namespace ExportTasks
 				{
 					if (field.__n78998f793778bde12540f073() == StringTable.α())
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (titleFormat != null && !string.IsNullOrEmpty(titleFormat.customFormat))
 						{
 							// An unmatched title gives a default entry, which is passed on as it
@@ -761,7 +761,7 @@ namespace ExportTasks
 						|| string.Equals(field.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
 						|| field.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (dateFormat != null && !string.IsNullOrEmpty(dateFormat.customFormat))
 						{
 							DateTime dateValue = DateTime.MinValue;
@@ -782,7 +782,7 @@ namespace ExportTasks
 					{
 						try
 						{
-							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 							if (lookupFormat != null && !string.IsNullOrEmpty(lookupFormat.customFormat))
 							{
 								string[] values = MetadataResolver.SplitValues(valueText);
@@ -818,7 +818,7 @@ namespace ExportTasks
 					}
 					else if (field.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (choiceFormat != null && !string.IsNullOrEmpty(choiceFormat.customFormat))
 						{
 							string[] choices = valueText.Split(',');
@@ -850,7 +850,7 @@ namespace ExportTasks
 					else
 					{
 						MetadataResolver resolver = MetadataResolver.Create(field, result, timeZoneId, null, string.Empty, null, null, exportTask.LogId);
-						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (customFormat != null && !string.IsNullOrEmpty(customFormat.customFormat))
 						{
 							result = resolver.ResolveWithFormat(customFormat);

@@ -56,14 +56,14 @@ namespace ExportTasks
 						default:
 							foreach (ExportApi.ExportContext2 item5 in list)
 							{
-								yd.csc.Rows.Add(text3, item5.ytPx1Z(), item5.__n78998f793778bde12540f073(), true);
+								yd.csc.Rows.Add(text3, item5.GetDisplayName(), item5.__n78998f793778bde12540f073(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.SelectedColumns:
 							// A field is kept if it is a selected name and passes the visibility
 							// check, or if its internal name equals ReadText299.
 							foreach (ExportApi.ExportContext2 item6 in from x in list
-							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.ytPx1Z()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
+							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.GetDisplayName()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
 								if (item6 is null)
@@ -72,7 +72,7 @@ namespace ExportTasks
 								}
 								else
 								{
-									yd.csc.Rows.Add(text3, item6.ytPx1Z(), item6.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item6.GetDisplayName(), item6.__n78998f793778bde12540f073(), true);
 								}
 							}
 							break;
@@ -83,7 +83,7 @@ namespace ExportTasks
 							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
-								yd.csc.Rows.Add(text3, item7.ytPx1Z(), item7.__n78998f793778bde12540f073(), true);
+								yd.csc.Rows.Add(text3, item7.GetDisplayName(), item7.__n78998f793778bde12540f073(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.CustomColumns:
@@ -91,11 +91,11 @@ namespace ExportTasks
 							{
 								if (!item8.__n0d854899206c6f0fc274e1f1() && (!(item8.__n78998f793778bde12540f073() != StringTable.ReadText290()) || !item8.__n9b0c9453e3f0e04cee73e708()))
 								{
-									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
 								}
 								else if (string.Equals(item8.GetInternalName(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
 								}
 							}
 							break;
@@ -103,7 +103,7 @@ namespace ExportTasks
 					}
 					foreach (ExportApi.ExportContext2 item9 in list)
 					{
-						yd.shqTH.Rows.Add(text3, item9.ytPx1Z(), item9.__n78998f793778bde12540f073());
+						yd.shqTH.Rows.Add(text3, item9.GetDisplayName(), item9.__n78998f793778bde12540f073());
 					}
 					// Each configured filter field with no list field of the same display name
 					// (ignoring case) is recorded in cse.
@@ -114,7 +114,7 @@ namespace ExportTasks
 							bool flag = false;
 							foreach (ExportApi.ExportContext2 item10 in list)
 							{
-								if (string.Equals(item10.ytPx1Z(), current2.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+								if (string.Equals(item10.GetDisplayName(), current2.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									flag = true;
 								}

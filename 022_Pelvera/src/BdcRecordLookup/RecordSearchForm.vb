@@ -103,7 +103,7 @@ Public Class RecordSearchForm
 
         For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In yszPVZ.__ne076367b87d8001260849ec1().__nec6e1c77fb34b500939e1aa0()
             If fieldKey.Equals(mapping.GetInternalName()) Then
-                displayName = mapping.ytPx1Z()
+                displayName = mapping.GetDisplayName()
                 Exit For
             End If
         Next
@@ -176,7 +176,7 @@ Public Class RecordSearchForm
                 ' SearchListItemInBdc. For example, "Customer Name" becomes "Customer+Name".
                 Dim fieldKey As String = System.Web.HttpUtility.UrlEncode(yszPVZ.__nfe992a2d57fd59caf07fdf47())
                 If (yszPVZ.__nc312caf21eec4c970d231878().ContainsKey(fieldKey)) Then
-                    selectedFieldTitle = yszPVZ.ytPx1Z()
+                    selectedFieldTitle = yszPVZ.GetDisplayName()
                     Dim binding As String
                     Dim mappedFieldKey As String = yszPVZ.__nc312caf21eec4c970d231878()(fieldKey)
                     binding = GetFieldDisplayName(mappedFieldKey)
@@ -229,7 +229,7 @@ Public Class RecordSearchForm
                     For Each se As Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SecondaryBdcDetails In list.SecondaryBdcValues
                         encodedFieldName = System.Web.HttpUtility.UrlEncode(se.SecondaryBdcFieldName)
                         If yszPVZ.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
-                            selectedFieldTitle = yszPVZ.ytPx1Z()
+                            selectedFieldTitle = yszPVZ.GetDisplayName()
                             valueToBind = yszPVZ.__nc312caf21eec4c970d231878()(encodedFieldName)
                             Dim bindingValue As String = GetFieldDisplayName(valueToBind)
                             Me.AddColumnToDataGrid(BDCRecordsDatagridView, bindingValue, bindingValue)

@@ -439,7 +439,7 @@ namespace ListUpdaterEngine
                         if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.rtMrnZ() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
                         {
                             requiredValueMissing = true;
-                            messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());
+                            messages.AppendLine(u.zh() + field.GetDisplayName() + u.ajt());
                         }
                         choiceValuesHandled = true;
                     }
@@ -457,7 +457,7 @@ namespace ListUpdaterEngine
                             if ((isRequired && (field.rtMrnZ() == string.Empty)) && (fieldValue == string.Empty))
                             {
                                 requiredValueMissing = true;
-                                messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());
+                                messages.AppendLine(u.zh() + field.GetDisplayName() + u.ajt());
                             }
                         }
                     }

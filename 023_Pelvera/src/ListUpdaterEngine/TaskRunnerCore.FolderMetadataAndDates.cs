@@ -299,7 +299,7 @@ namespace ListUpdaterEngine
 							{
 								LzuhVZ += b.y.aay();
 							}
-							LzuhVZ = LzuhVZ + b.y.adk() + value.ytPx1Z() + b.y.agq();
+							LzuhVZ = LzuhVZ + b.y.adk() + value.GetDisplayName() + b.y.agq();
 							ubryP = (ubryP || LzuhVZ != string.Empty);
 						}
 					}

@@ -50,7 +50,7 @@ namespace ListUpdaterEngine
 						// them as excluded; processedFields keeps a field that several columns map
 						// to from being validated twice.
 						field = gs.lzLcFZ[column];
-						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
+						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
@@ -139,7 +139,7 @@ namespace ListUpdaterEngine
 
 						// Same skip rules as tgfWZ, except that a column must always be listed in
 						// HCi25 to be processed here.
-						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
+						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
@@ -458,7 +458,7 @@ namespace ListUpdaterEngine
 						if (isRequired && field.rtMrnZ() == string.Empty && convertedValue.Replace(b.y.adj(), "").Trim() == string.Empty)
 						{
 							hasMissingRequired = true;
-							messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());
+							messages.AppendLine(b.y.adk() + field.GetDisplayName() + b.y.adl());
 						}
 					}
 				}
@@ -476,7 +476,7 @@ namespace ListUpdaterEngine
 							if (isRequired && field.rtMrnZ() == string.Empty && convertedValue == string.Empty)
 							{
 								hasMissingRequired = true;
-								messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());
+								messages.AppendLine(b.y.adk() + field.GetDisplayName() + b.y.adl());
 							}
 						}
 					}

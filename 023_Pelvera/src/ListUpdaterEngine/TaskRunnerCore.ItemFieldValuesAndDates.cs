@@ -54,7 +54,7 @@ namespace ListUpdaterEngine
                         // Fields matched here are never written from mapped columns. Among them
                         // are the ones named by acb and Р, which UpdateSystemDates sets itself, so
                         // a column mapped to them has no effect here.
-                        if (string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 
+                        if (string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 
                             || string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
                             || string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
                             || string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
@@ -169,7 +169,7 @@ namespace ListUpdaterEngine
                         {
                             continue;
                         }
-                        if (string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 
+                        if (string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 || (((((((((string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 
                             || string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
                             || string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 
                             || string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0) 

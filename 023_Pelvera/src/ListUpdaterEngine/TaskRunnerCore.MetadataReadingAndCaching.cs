@@ -390,7 +390,7 @@ namespace ListUpdaterEngine
                         try
                         {
                             jj = b.y.ano();
-                            XPmaEZ = value.ytPx1Z();
+                            XPmaEZ = value.GetDisplayName();
                             // jk must hold ft before eaBt runs. The same ft is then passed to the
                             // value.
                             jk = ft;

@@ -724,7 +724,7 @@ namespace ListUpdaterEngine
                                     // avoid walking the field collection again.
                                     if (gz != ItemActionOptions.CreateNew)
                                     {
-                                        if (RkN6QZ == null || string.Compare(gw, RkN6QZ.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0)
+                                        if (RkN6QZ == null || string.Compare(gw, RkN6QZ.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
                                         {
                                             // In this case the reference option is switched off on
                                             // the shared settings object gn, so every later row in
@@ -747,7 +747,7 @@ namespace ListUpdaterEngine
                                     // gw and gy are taken from the field that was found, so later
                                     // rows compare against its real name and not the spelling from
                                     // the file.
-                                    gw = RkN6QZ.ytPx1Z();
+                                    gw = RkN6QZ.GetDisplayName();
                                     gy = RkN6QZ.GetInternalName();
                                     if (RkN6QZ.__ncf41e033f3c781e2bc94b62d())
                                     {
@@ -990,7 +990,7 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            if (string.Compare(field.ytPx1Z(), fieldName.Trim(), true, CultureInfo.InvariantCulture) == 0 || string.Compare(field.ytPx1Z().Replace(b.y.Ќ(), b.y.Ў()), fieldName, true, CultureInfo.InvariantCulture) == 0)
+                            if (string.Compare(field.GetDisplayName(), fieldName.Trim(), true, CultureInfo.InvariantCulture) == 0 || string.Compare(field.GetDisplayName().Replace(b.y.Ќ(), b.y.Ў()), fieldName, true, CultureInfo.InvariantCulture) == 0)
                             {
                                 foundField = field;
                                 break;

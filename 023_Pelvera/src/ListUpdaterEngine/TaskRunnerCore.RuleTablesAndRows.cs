@@ -326,7 +326,7 @@ namespace ListUpdaterEngine
                                 // Rules are matched to columns by display name. The built text
                                 // points at the suffixed internal name, which is the column jwXnRZ
                                 // adds.
-                                if (code.ytPx1Z() == rule.SubRules.DisplayName)
+                                if (code.GetDisplayName() == rule.SubRules.DisplayName)
                                 {
                                     columnavail = true;
                                     // If the types do not fit under kn, no filter text is built
@@ -336,7 +336,7 @@ namespace ListUpdaterEngine
                                         // sr_temp is the same object as rule.SubRules, so changing
                                         // its names also changes the rule's stored sub-rule.
                                         sr_temp = rule.SubRules;
-                                        sr_temp.DisplayName = code.ytPx1Z() + b.y.atp();
+                                        sr_temp.DisplayName = code.GetDisplayName() + b.y.atp();
                                         sr_temp.InternalName = code.GetInternalName() + b.y.ask();
                                         #region
 

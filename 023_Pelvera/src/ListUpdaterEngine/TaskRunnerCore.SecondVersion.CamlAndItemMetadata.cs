@@ -787,7 +787,7 @@ namespace ListUpdaterEngine
 							{
 								this.LzuhVZ,
 								a.y.ys(),
-								field.ytPx1Z(),
+								field.GetDisplayName(),
 								a.y.alk()
 							});
 							this.ubryP = (this.ubryP || this.LzuhVZ != string.Empty);

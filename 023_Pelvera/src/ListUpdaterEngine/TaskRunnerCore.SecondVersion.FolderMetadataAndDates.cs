@@ -347,7 +347,7 @@ namespace ListUpdaterEngine
                                 {
                                     this.LzuhVZ = (this.LzuhVZ + a.y.ε());
                                 }
-                                this.LzuhVZ = (this.LzuhVZ + (a.y.ys() + (mappedColumn.ytPx1Z() + a.y.alk())));
+                                this.LzuhVZ = (this.LzuhVZ + (a.y.ys() + (mappedColumn.GetDisplayName() + a.y.alk())));
                                 this.ubryP = ((this.ubryP 
                                             || (this.LzuhVZ != string.Empty)));
                             }

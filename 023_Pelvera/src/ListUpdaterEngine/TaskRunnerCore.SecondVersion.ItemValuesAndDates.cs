@@ -49,7 +49,7 @@ namespace ListUpdaterEngine
                         // it, or, in the um mode, when the column is not in gn.
                         field = gq.lzLcFZ[column];
                         if (field == null ||
-                            string.Compare(a.y.aek(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.aek(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.ahl(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.ua(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -154,7 +154,7 @@ namespace ListUpdaterEngine
                         // The same skip rules as the plain pass, except the column must be in
                         // HCi25 in every mode.
                         if (field == null ||
-                            string.Compare(a.y.aek(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(a.y.aek(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.ahl(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.ua(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||

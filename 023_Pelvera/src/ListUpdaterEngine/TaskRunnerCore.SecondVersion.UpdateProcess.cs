@@ -496,7 +496,7 @@ namespace ListUpdaterEngine
                                             // match, it is looked up again by name through hu.
                                             if ((gx != ItemActionOptions.CreateNew))
                                             {
-                                                if ((RkN6QZ == null || string.Compare(gu, RkN6QZ.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0))
+                                                if ((RkN6QZ == null || string.Compare(gu, RkN6QZ.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
                                                 {
                                                     // When the default key is "Reference" but the
                                                     // reference column name is just the placeholder
@@ -525,7 +525,7 @@ namespace ListUpdaterEngine
                                         // again.
                                         if ((RkN6QZ != null))
                                         {
-                                            gu = RkN6QZ.ytPx1Z();
+                                            gu = RkN6QZ.GetDisplayName();
                                             gw = RkN6QZ.GetInternalName();
                                             if ((RkN6QZ.__ncf41e033f3c781e2bc94b62d()))
                                             {

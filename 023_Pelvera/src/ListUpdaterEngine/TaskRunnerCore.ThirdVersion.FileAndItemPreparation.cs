@@ -519,7 +519,7 @@ namespace ListUpdaterEngine
                         }
                         // Example: with "A" already recorded and a field titled "Title", the
                         // result is "A", a separator, then the zh/amt text wrapped around "Title".
-                        LzuhVZ = string.Concat(LzuhVZ, u.zh(), field.ytPx1Z(), u.amt());
+                        LzuhVZ = string.Concat(LzuhVZ, u.zh(), field.GetDisplayName(), u.amt());
                         ubryP = ubryP || LzuhVZ != string.Empty;
                     }
                 }

@@ -342,7 +342,7 @@ namespace ListUpdaterEngine {
                 {
                     // The name comparison ignores case and uses the invariant culture, so "Ref"
                     // and "REF" match.
-                    if ((string.Compare(this.fl.Metadata.ReferenceColumn, field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                    if ((string.Compare(this.fl.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                     {
                         switch (this.gc)
                         {
@@ -404,8 +404,8 @@ namespace ListUpdaterEngine {
                         // IsReferenceColumnSkipped says so. In ua mode, a column not listed in fm
                         // is skipped as well.
                         if ((field == null) 
-                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -433,7 +433,7 @@ namespace ListUpdaterEngine {
                             {
                                 // The row's column names use '#' where field names have '.'. For
                                 // example, field "Doc.Type" is read from row column "Doc#Type".
-                                value = row[field.ytPx1Z().Replace('.', '#')].ToString();
+                                value = row[field.GetDisplayName().Replace('.', '#')].ToString();
                             }
                             else
                             {
@@ -466,7 +466,7 @@ namespace ListUpdaterEngine {
                         }
                         else
                         {
-                            value = row[field.ytPx1Z().Replace('.', '#')].ToString();
+                            value = row[field.GetDisplayName().Replace('.', '#')].ToString();
                         }
                         fieldValue = string.Empty;
                         error = string.Empty;
@@ -606,8 +606,8 @@ namespace ListUpdaterEngine {
                         field = null;
                         field = this.fp.lzLcFZ[column];
                         if ((field == null) 
-                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -695,8 +695,8 @@ namespace ListUpdaterEngine {
                         field = null;
                         field = this.fp.lzLcFZ[column];
                         if ((field == null) 
-                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 

@@ -53,8 +53,8 @@ namespace ListUpdaterEngine
                         // already handled, or when jl rejects it for this target. In the mode
                         // compared against u.ua(), only columns named in fn are kept.
                         if(field == null ||
-                            string.Compare(u.vp(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(u.vo(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.vo(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 || 
                             string.Compare(u.ahd(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
                             string.Compare(u.Ϊ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
                             string.Compare(u.έ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
@@ -150,8 +150,8 @@ namespace ListUpdaterEngine
                         field = fp.lzLcFZ[column];
                         
                         if(field == null ||
-                            string.Compare(u.vp(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(u.vo(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.vo(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 || 
                             string.Compare(u.ahd(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
                             string.Compare(u.Ϊ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
                             string.Compare(u.έ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 

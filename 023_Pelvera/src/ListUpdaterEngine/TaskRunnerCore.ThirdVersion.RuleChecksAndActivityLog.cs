@@ -316,8 +316,8 @@ namespace ListUpdaterEngine
                             // There are two matches, both ignoring case: the field name against
                             // the trimmed destination, or the name with u.xg() replaced by u.xh()
                             // against the destination as given. The first matching field wins.
-                            if ((String.Compare(item.ytPx1Z(), destinationField.Trim(), true, CultureInfo.InvariantCulture) == 0) ||
-                                (String.Compare(item.ytPx1Z().Replace(u.xg(), u.xh()), destinationField, true, CultureInfo.InvariantCulture) == 0))
+                            if ((String.Compare(item.GetDisplayName(), destinationField.Trim(), true, CultureInfo.InvariantCulture) == 0) ||
+                                (String.Compare(item.GetDisplayName().Replace(u.xg(), u.xh()), destinationField, true, CultureInfo.InvariantCulture) == 0))
                             {
                                 cabField = item;
                                 break;
@@ -1024,7 +1024,7 @@ namespace ListUpdaterEngine
                         // the same filter pjszUZ uses.
                         if (field.q4CKF())
                         {
-                            gu.AddLibraryColumnRow(librowItem, field.ytPx1Z(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());
+                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());
                         }
                     }
                 }
@@ -1072,7 +1072,7 @@ namespace ListUpdaterEngine
                                 cabitem = fp.lzLcFZ[item];
                                 if (cabitem != null)
                                 {
-                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.ytPx1Z(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
+                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
                                 }
                                 else
                                 {

@@ -244,7 +244,7 @@ namespace ListUpdaterEngine
                             {
                                 // Matching is by display name. The first field that matches is
                                 // used, and the break below ends the search.
-                                if (field.ytPx1Z() == rule.SubRules.DisplayName)
+                                if (field.GetDisplayName() == rule.SubRules.DisplayName)
                                 {
                                     isFound = true;
                                     if (this.IsTypeCompatible(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
@@ -253,7 +253,7 @@ namespace ListUpdaterEngine
                                         // Both names are switched to the suffixed forms, so the
                                         // expression points at the columns that
                                         // AddCustomFieldColumns created.
-                                        subRules.DisplayName = field.ytPx1Z() + u.zf();
+                                        subRules.DisplayName = field.GetDisplayName() + u.zf();
                                         subRules.InternalName = field.GetInternalName() + u.xp();
                                         if (subRules.Operator == u.zg() || subRules.Operator == u.axs())
                                         {

@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                         try
                         {
                             gy = u.acp();
-                            XPmaEZ = item.ytPx1Z();
+                            XPmaEZ = item.GetDisplayName();
                             gz = dn;
                             eaBt();
                             item.__n29c2943c8ef53aa50dfb40b3(dn);

@@ -27,7 +27,7 @@ namespace ListUpdaterEngine {
                     // single-value field then rejects the input with an error and writes nothing.
                     // A leading ';' passes this check and is looked up as part of the label.
                     if (trimmed.IndexOf(';') > 0) {
-                        error = string.Concat(u.apm(), field.ytPx1Z(), u.ajk());
+                        error = string.Concat(u.apm(), field.GetDisplayName(), u.ajk());
                     } else if (fs != null && fs.axc) {
                         Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = Sbt2FZ(field, trimmed, lcid);
                         if (term == null && field.CZrFY()) {
@@ -49,7 +49,7 @@ namespace ListUpdaterEngine {
                             lookupValue = string.Concat(wssId, u.ajs(), termValue);
                         } else if (string.IsNullOrEmpty(error)) {
                             notFound = trimmed;
-                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.ytPx1Z(), u.apq() });
+                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.GetDisplayName(), u.apq() });
                         }
                         // A creation failure sets error, so nothing is written. An unresolved term
                         // leaves lookupValue empty, so nothing is written either.
@@ -69,7 +69,7 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else if ((object)field != null) {
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine {
                             lookupValue = string.Concat(wssId, u.ajs(), termValue);
                         } else if (string.IsNullOrEmpty(error)) {
                             notFound = trimmed;
-                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.ytPx1Z(), u.apq() });
+                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.GetDisplayName(), u.apq() });
                         }
                         if (string.IsNullOrEmpty(error) && !string.IsNullOrEmpty(lookupValue)) {
                             try {
@@ -102,11 +102,11 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else {
-                        error = string.Concat(u.apu(), field.ytPx1Z(), u.ajk());
+                        error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), ex.Message);
@@ -169,16 +169,16 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         // This runs after the write attempt and overwrites error.
                         // Invalid-character labels take precedence over not-found labels, and both
                         // replace any exception message set in the loop.
                         if (!string.IsNullOrEmpty(invalid)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.apz(), invalid);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.apz(), invalid);
                         } else if (!string.IsNullOrEmpty(notFound)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.aqa(), notFound);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.aqa(), notFound);
                         }
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
@@ -213,16 +213,16 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         if (!string.IsNullOrEmpty(invalid)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.apz(), invalid);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.apz(), invalid);
                         } else if (!string.IsNullOrEmpty(notFound)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.aqa(), notFound);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.aqa(), notFound);
                         }
                     } else {
-                        error = string.Concat(u.apu(), field.ytPx1Z(), u.ajk());
+                        error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), ex.Message);

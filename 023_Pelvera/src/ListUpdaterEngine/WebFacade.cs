@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
 
                                                     // Each entry ends with a newline, so the check above
                                                     // only matters for text that was added elsewhere.
-                                                    _UpdateStatus += "+ " + metaData.ytPx1Z() + Environment.NewLine;
+                                                    _UpdateStatus += "+ " + metaData.GetDisplayName() + Environment.NewLine;
                                                     _metadataRuleResult = _metadataRuleResult || (_UpdateStatus != string.Empty);
                                                 }
                                             }
@@ -1364,7 +1364,7 @@ namespace ListUpdaterEngine
             {
                 if (_MappingColumn != null)
                 {
-                    if (String.Compare(_MdRule.Metadata.ReferenceColumn, _MappingColumn.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0)
+                    if (String.Compare(_MdRule.Metadata.ReferenceColumn, _MappingColumn.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0)
                     {
                         switch (_ItemAction)
                         {

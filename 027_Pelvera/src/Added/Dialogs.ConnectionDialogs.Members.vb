@@ -417,7 +417,7 @@ Namespace __ncc4788e0565f8959b622c539
             Return _list.oTY9vZ()
         End Function
 
-        Public Function ytPx1Z() As String
+        Public Function GetDisplayName() As String
             Return _list.RpBinZ()
         End Function
 

@@ -1029,7 +1029,7 @@ Public Class FileBrowserForm
                     If site.__n44743630dc4ac83e8f128480 = 1 AndAlso Not site.oTY9vZ Then
 
 
-                        Dim siteNode As New TreeNode(site.ytPx1Z)
+                        Dim siteNode As New TreeNode(site.GetDisplayName)
                         siteNode.ImageKey = Strings2.dar
                         siteNode.SelectedImageKey = Strings2.dar
                         siteNode.Tag = site.__n146b601a6eddf6b8feebfbba

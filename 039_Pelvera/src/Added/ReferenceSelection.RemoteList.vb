@@ -85,10 +85,6 @@ Namespace ReferenceSelection
         Public Function GetDisplayName() As String
             Return displayName
         End Function
-
-        Public Function ytPx1Z() As String
-            Return displayName
-        End Function
     End Class
 
     Public Module RemoteLists

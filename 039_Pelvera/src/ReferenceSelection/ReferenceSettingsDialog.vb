@@ -484,7 +484,7 @@ Partial Public Class ReferenceSettingsDialog
                 If Me.drDtpZ.__nec6e1c77fb34b500939e1aa0() IsNot Nothing Then
                     Dim field As ReferenceItem
                     For Each field In Me.drDtpZ.__nec6e1c77fb34b500939e1aa0()
-                        Me.AvailableFieldsListBox.Items.Add(field.ytPx1Z())
+                        Me.AvailableFieldsListBox.Items.Add(field.GetDisplayName())
                     Next
                     ' The list is sorted and uses MultiSimple selection, so this preselects the
                     ' alphabetically first field.

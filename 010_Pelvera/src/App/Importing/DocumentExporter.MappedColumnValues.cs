@@ -183,7 +183,7 @@ namespace App.Importing
 							// cfu-prefixed form used only in the error log.
 							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
 						}
-						else if (!(String.Equals(currentField.ytPx1Z(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
+						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetInternalName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetInternalName(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetInternalName(), ImportMessages.cfv(), StringComparison.InvariantCultureIgnoreCase) ||
@@ -210,7 +210,7 @@ namespace App.Importing
 						// On failure the exception text becomes the return value, so callers must
 						// not assume a non-empty result means success.
 						result = ex.Message;
-						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgb(), new System.Object[] { itemName, currentField.ytPx1Z(), storedValue, ex.Message });
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgb(), new System.Object[] { itemName, currentField.GetDisplayName(), storedValue, ex.Message });
 					}
 					return result;
 				}
@@ -238,12 +238,12 @@ namespace App.Importing
 							storedValue = ImportMessages.cfu() + message;
 							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
 						}
-						else if (!(String.Equals(currentField.ytPx1Z(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cgc(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cgd(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cge(), StringComparison.InvariantCultureIgnoreCase)))
+						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cgc(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cgd(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cge(), StringComparison.InvariantCultureIgnoreCase)))
 						{
 							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
@@ -257,7 +257,7 @@ namespace App.Importing
 					catch (System.Exception ex)
 					{
 						result = ex.Message;
-						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgf(), new System.Object[] { itemName, currentField.ytPx1Z(), storedValue, ex.Message });
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgf(), new System.Object[] { itemName, currentField.GetDisplayName(), storedValue, ex.Message });
 					}
 				}
 			}

@@ -154,7 +154,7 @@ namespace App.Importing
                                     {
                                         // The query is lazy: it runs when Count() is called and
                                         // again for each First(). A column matches when its name
-                                        // equals ytPx1Z() ignoring case, or equals ytPx1Z() with
+                                        // equals GetDisplayName() ignoring case, or equals GetDisplayName() with
                                         // every buq() replaced by bxa(). That test is the
                                         // current-culture, case-insensitive String.Compare.
                                         // Columns named п() or р() never match, compared in
@@ -162,7 +162,7 @@ namespace App.Importing
                                         // columns order is used.
                                         IEnumerable<ColumnPair<DataColumn, CacheKey>>
                                             columnMatches =
-                                            from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.ytPx1Z(), theColumn.ColumnName, true) == 0 || String.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
+                                            from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.GetDisplayName(), theColumn.ColumnName, true) == 0 || String.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
                                             select new ColumnPair<DataColumn, CacheKey>(theColumn, listField);
 
                                         // A field whose GetInternalName() equals
@@ -392,9 +392,9 @@ namespace App.Importing
                                     catch (Exception ex)
                                     {
                                         // Per-field catch: a failing field is logged with its
-                                        // ytPx1Z() and the loop moves on to the next field. No
+                                        // GetDisplayName() and the loop moves on to the next field. No
                                         // failure flag is set in this mode.
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awo(), new object[] { listField.ytPx1Z(), ex.Message });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awo(), new object[] { listField.GetDisplayName(), ex.Message });
                                     }
                                 }
                             }
@@ -645,7 +645,7 @@ namespace App.Importing
                                     }
                                     catch (Exception ex)
                                     {
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awp(), new object[] { listField.ytPx1Z(), ex.Message });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awp(), new object[] { listField.GetDisplayName(), ex.Message });
                                     }
                                 }
                             }
@@ -804,7 +804,7 @@ namespace App.Importing
                                 }
                                 catch (Exception ex)
                                 {
-                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awq(), new object[] { listField.ytPx1Z(), ex.Message });
+                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awq(), new object[] { listField.GetDisplayName(), ex.Message });
                                 }
                             }
                         }
@@ -864,7 +864,7 @@ namespace App.Importing
 
 
                                         // A mapping matches only when its Destination equals
-                                        // ytPx1Z() under a case-insensitive comparison. Only the
+                                        // GetDisplayName() under a case-insensitive comparison. Only the
                                         // first matching entry in ColumnMapping.Columns order is
                                         // used. mappingSettings and its ColumnMapping are
                                         // dereferenced without a check, so they must be set in
@@ -875,7 +875,7 @@ namespace App.Importing
                                                 MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>
                                             >
                                             mappingMatches =
-                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.ytPx1Z(), theMapping.Destination, true) == 0 || String.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && String.Compare(theMapping.Destination, listField.ytPx1Z(), true) == 0)
+                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.GetDisplayName(), theMapping.Destination, true) == 0 || String.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && String.Compare(theMapping.Destination, listField.GetDisplayName(), true) == 0)
                                             select new MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>(theMapping, listField);
 
                                         if (
@@ -1208,7 +1208,7 @@ namespace App.Importing
                                     }
                                     catch (Exception ex)
                                     {
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awx(), new object[] { listField.ytPx1Z(), ex.Message });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awx(), new object[] { listField.GetDisplayName(), ex.Message });
                                     }
                                 }
                             }
@@ -1268,7 +1268,7 @@ namespace App.Importing
                                         {
                                             IEnumerable<ColumnPair<DataColumn, CacheKey>>
                                                 columnMatches =
-                                                from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.ytPx1Z(), theColumn.ColumnName, true) == 0 || String.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
+                                                from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.GetDisplayName(), theColumn.ColumnName, true) == 0 || String.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
                                                 select new ColumnPair<DataColumn, CacheKey>(theColumn, listField);
 
                                             if (columnMatches.Count() > 0)
@@ -1303,7 +1303,7 @@ namespace App.Importing
                                                 MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>
                                             >
                                             mappingMatches =
-                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.ytPx1Z(), theMapping.Destination, true) == 0 || string.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && string.Compare(theMapping.Destination, listField.ytPx1Z(), true) == 0)
+                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.GetDisplayName(), theMapping.Destination, true) == 0 || string.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && string.Compare(theMapping.Destination, listField.GetDisplayName(), true) == 0)
                                             select new MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>(theMapping, listField);
 
 
@@ -1385,12 +1385,12 @@ namespace App.Importing
 
                                             if (columns != null)
                                             {
-                                                DataColumn exactColumn = columns.Find(theColumn => string.Equals(theColumn.ColumnName, listField.ytPx1Z()));
+                                                DataColumn exactColumn = columns.Find(theColumn => string.Equals(theColumn.ColumnName, listField.GetDisplayName()));
 
                                                 if (exactColumn != null)
                                                 {
                                                     // For any mapping type, the column whose name equals
-                                                    // ytPx1Z() exactly (ordinal, case-sensitive) is
+                                                    // GetDisplayName() exactly (ordinal, case-sensitive) is
                                                     // removed from aeo, so the user mapping takes over
                                                     // from the direct column match made earlier for this
                                                     // field. A column that matched only ignoring case,
@@ -1785,7 +1785,7 @@ namespace App.Importing
 
         /// <summary>
         /// Rebuilds SG0O7 from mappingSettings.MetadataSettings. For each option that writes a
-        /// value into a user-chosen column, every field whose ytPx1Z() equals the chosen name
+        /// value into a user-chosen column, every field whose GetDisplayName() equals the chosen name
         /// (invariant culture, ignoring case) is added. Clearing first stops repeated calls from
         /// piling up entries.
         /// </summary>
@@ -1809,7 +1809,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileCreatedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1825,7 +1825,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileModifiedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1841,7 +1841,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderCreatedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1857,7 +1857,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderModifiedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1873,7 +1873,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderCreatedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1889,7 +1889,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderModifiedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1905,7 +1905,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileCreatedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1921,7 +1921,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileModifiedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1937,7 +1937,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentType, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentType, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1953,7 +1953,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentType, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentType, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1971,13 +1971,13 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
                         else
                         {
-                            if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
+                            if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
                             {
                                 SG0O7.Add(listField);
                             }
@@ -1994,13 +1994,13 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
                         else
                         {
-                            if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
+                            if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
                             {
                                 SG0O7.Add(listField);
                             }
@@ -2018,7 +2018,7 @@ namespace App.Importing
 
         /// <summary>
         /// A null field counts as a system column, so callers treat it as excluded. A listed field
-        /// is logged by its ytPx1Z() every time it is queried. A null SG0O7 gives false. The answer
+        /// is logged by its GetDisplayName() every time it is queried. A null SG0O7 gives false. The answer
         /// reflects the last CollectSystemColumns run; SG0O7 starts empty, so before any run every
         /// non-null field gives false.
         /// </summary>
@@ -2028,7 +2028,7 @@ namespace App.Importing
             {
                 if (SG0O7 != null && SG0O7.Contains(listField))
                 {
-                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.auo(), listField.ytPx1Z());
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.auo(), listField.GetDisplayName());
 
                     return true;
                 }

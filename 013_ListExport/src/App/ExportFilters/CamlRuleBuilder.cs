@@ -1315,7 +1315,7 @@ namespace App.ExportFilters {
                 {
                     return candidate;
                 }
-                if (string.Equals(candidate.ytPx1Z(), name, StringComparison.InvariantCultureIgnoreCase))
+                if (string.Equals(candidate.GetDisplayName(), name, StringComparison.InvariantCultureIgnoreCase))
                 {
                     return candidate;
                 }

@@ -25,7 +25,7 @@ namespace App.Resources
             DefaultValue = string.Empty;
             Field = headerHandler;
             this.ajg = headerHandler.O8OGwZ();
-            ColumnName = headerHandler.ytPx1Z();
+            ColumnName = headerHandler.GetDisplayName();
             FieldType = headerHandler.__n78998f793778bde12540f073();
             DefaultValue = defaultValue;
             TaskId = taskId;

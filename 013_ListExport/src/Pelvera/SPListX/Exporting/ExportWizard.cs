@@ -519,10 +519,10 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The comparison ignores case, but the server's own spelling is what gets
                     // stored in selectedScope.
-                    if (string.Compare(searchScope.ytPx1Z(), allScopes.SearchRuleSettings.scope,
+                    if (string.Compare(searchScope.GetDisplayName(), allScopes.SearchRuleSettings.scope,
                                        StringComparison.InvariantCultureIgnoreCase) == 0)
                     {
-                        selectedScope = searchScope.ytPx1Z();
+                        selectedScope = searchScope.GetDisplayName();
                         scopeFound = true;
                     }
                 }

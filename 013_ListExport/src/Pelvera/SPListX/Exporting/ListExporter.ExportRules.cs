@@ -1010,7 +1010,7 @@ namespace Pelvera.SPListX.Exporting
                             // DataColumnCollection.Add from throwing when two selections resolve
                             // to the same field or a fixed column has the same name.
                             if (string.Equals(fieldEntry.DisplayName,
-                                field.ytPx1Z(),
+                                field.GetDisplayName(),
                                               StringComparison.
                                                   InvariantCultureIgnoreCase)
                                 && field.GetInternalName() != b.ar.Ѓ() &&

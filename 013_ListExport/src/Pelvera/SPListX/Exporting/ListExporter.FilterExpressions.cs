@@ -47,7 +47,7 @@ namespace Pelvera.SPListX.Exporting
                             // only on a match. After the loop it shows whether some column matched
                             // this rule. With an empty column list it keeps its value from the
                             // previous rule.
-                            if (!string.Equals(column.ytPx1Z(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                            if (!string.Equals(column.GetDisplayName(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = false;
                                 continue;
@@ -65,7 +65,7 @@ namespace Pelvera.SPListX.Exporting
                                 // The column's own display name and internal name replace what the
                                 // user typed. Conditions then use the list's exact names, not the
                                 // user's casing.
-                                subRules.DisplayName = column.ytPx1Z();
+                                subRules.DisplayName = column.GetDisplayName();
                                 subRules.InternalName = column.GetInternalName();
                                 relation = subRules.Relation;
                                 // The untrimmed rule text is kept because the or and and-not
@@ -259,7 +259,7 @@ namespace Pelvera.SPListX.Exporting
                         rules.SubRules.DisplayName = rules.SubRules.DisplayName.Replace(b.ar.н(), string.Empty).Trim();
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in (IEnumerable)this.drDtpZ.__nec6e1c77fb34b500939e1aa0())
                         {
-                            if (!string.Equals(column.ytPx1Z(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                            if (!string.Equals(column.GetDisplayName(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = false;
                                 continue;
@@ -270,7 +270,7 @@ namespace Pelvera.SPListX.Exporting
                                 string relation;
                                 string originalRule;
                                 subRules = rules.SubRules;
-                                subRules.DisplayName = column.ytPx1Z();
+                                subRules.DisplayName = column.GetDisplayName();
                                 subRules.InternalName = column.GetInternalName();
                                 relation = subRules.Relation;
                                 originalRule = rules.InternalRule;

@@ -585,7 +585,7 @@ namespace Pelvera.SPListX.Exporting
 						try
 						{
 							string text3 = string.Empty;
-							__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.avu(), bg.avv(), field.ytPx1Z());
+							__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
 							text3 = field.rQfWqZ(listItem as __n5b65c8d2f999be42dfda165b);
 							// For list rows (IsList), rich text is HTML-decoded before writing.
 							// Document rows keep the text as stored.

@@ -438,7 +438,7 @@ namespace Pelvera.SPListX.Exporting
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
                     {
-                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.ytPx1Z(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
+                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
                     }
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
 
@@ -451,7 +451,7 @@ namespace Pelvera.SPListX.Exporting
                             // Only condition fields with no matching column in drDtpZ go to kk.
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in drDtpZ.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(data.ytPx1Z(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(data.GetDisplayName(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     found = true;
                                 }
@@ -792,7 +792,7 @@ namespace Pelvera.SPListX.Exporting
         private static bool IsMatchingScope(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
             // This comparison uses the current culture and is case-sensitive.
-            return scopes.ytPx1Z().Equals(bg.ahg(), StringComparison.CurrentCulture);
+            return scopes.GetDisplayName().Equals(bg.ahg(), StringComparison.CurrentCulture);
         }
 
         private static string GetScopeValue(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
@@ -802,7 +802,7 @@ namespace Pelvera.SPListX.Exporting
 
         private static bool IsMatchingScopeForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
-            return scopes.ytPx1Z().Equals(bg.ahg(), StringComparison.CurrentCulture);
+            return scopes.GetDisplayName().Equals(bg.ahg(), StringComparison.CurrentCulture);
         }
 
         private static string GetScopeValueForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)

@@ -957,7 +957,7 @@ namespace Pelvera.SPListX.Exporting
             public bool ZkyctZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 c)
             {
                 // The name is compared ignoring case.
-                return c.ytPx1Z()
+                return c.GetDisplayName()
                         .Equals(aab, StringComparison.InvariantCultureIgnoreCase);
             }
         }

@@ -111,7 +111,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A field is matched to a column by display name, ignoring case.
                                 // Columns whose internal name is bg.г() are skipped.
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
+                                if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
                                     columnName = column.GetInternalName();
                                     // Convert.ToString turns a missing or null field into an empty
@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
+                                if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
                                     columnName = column.GetInternalName();
                                     value = System.Convert.ToString(folder.TqrxlZ()[columnName]);
@@ -388,7 +388,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
+                                if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
                                     columnName = column.GetInternalName();
                                     value = System.Convert.ToString(file.TqrxlZ()[columnName]);

@@ -57,7 +57,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
+                                modifiedByName = drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
                             }
                             // modifiedByName is declared outside the loop. If the lookup returns
                             // null, DisplayName gets the value found for an earlier rule, or an
@@ -69,14 +69,14 @@ namespace Pelvera.SPListX.Exporting
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
                         {
 
-                            if (string.Equals(field.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = true;
 
                                 if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
-                                    subRule.DisplayName = field.ytPx1Z();
+                                    subRule.DisplayName = field.GetDisplayName();
                                     subRule.InternalName = field.GetInternalName();
 
                                     string relation = subRule.Relation;
@@ -279,7 +279,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
+                                modifiedByName = drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
                             }
                             rule.SubRules.DisplayName = modifiedByName;
                         }
@@ -288,14 +288,14 @@ namespace Pelvera.SPListX.Exporting
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
                         {
 
-                            if (string.Equals(field.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = true;
 
                                 if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
-                                    subRule.DisplayName = field.ytPx1Z();
+                                    subRule.DisplayName = field.GetDisplayName();
                                     subRule.InternalName = field.GetInternalName();
 
                                     string relation = subRule.Relation;

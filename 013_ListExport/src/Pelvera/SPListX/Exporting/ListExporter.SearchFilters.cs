@@ -657,9 +657,9 @@ namespace Pelvera.SPListX.Exporting
                 // if several groups match, the last one found is used.
                 foreach (__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopeDisplayGroup in this.FgQFUZ)
                 {
-                    if (string.Compare(scopeDisplayGroup.ytPx1Z(), hw.SearchRuleSettings.Scope, StringComparison.InvariantCultureIgnoreCase) == 0)
+                    if (string.Compare(scopeDisplayGroup.GetDisplayName(), hw.SearchRuleSettings.Scope, StringComparison.InvariantCultureIgnoreCase) == 0)
                     {
-                        jt = scopeDisplayGroup.ytPx1Z();
+                        jt = scopeDisplayGroup.GetDisplayName();
                         retval = true;
                     }
                 }

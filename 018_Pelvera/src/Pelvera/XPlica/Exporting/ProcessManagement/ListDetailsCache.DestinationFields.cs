@@ -48,7 +48,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         else
                         {
                             cFields = from dField in _destinationList.__nec6e1c77fb34b500939e1aa0().Cast<IContentTypeField>()
-                                      where string.Equals(dField.ytPx1Z(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
+                                      where string.Equals(dField.GetDisplayName(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
                                       select dField;
                         }
 
@@ -69,11 +69,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             _specificValueFields.Add(cField, mColumns);
 
                             IContentTypeField field = null;
-                            // The update map is keyed by ytPx1Z(). If a field with that key is
+                            // The update map is keyed by GetDisplayName(). If a field with that key is
                             // already present, it is kept and this one is not added.
-                            if (!_destinationListUpdateFields.TryGetValue(cField.ytPx1Z(), out field))
+                            if (!_destinationListUpdateFields.TryGetValue(cField.GetDisplayName(), out field))
                             {
-                                _destinationListUpdateFields.Add(cField.ytPx1Z(), cField);
+                                _destinationListUpdateFields.Add(cField.GetDisplayName(), cField);
                             }
                             // Choice and lookup-caching setup run for every fixed-value field, in
                             // that order, after the field is registered for update.
@@ -338,7 +338,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         public Dictionary<string, IContentTypeField> AllFields
         {
-            // This holds every destination field registered for update, keyed by ytPx1Z(), with
+            // This holds every destination field registered for update, keyed by GetDisplayName(), with
             // the first field registered for each key.
             get { return _destinationListUpdateFields; }
         }

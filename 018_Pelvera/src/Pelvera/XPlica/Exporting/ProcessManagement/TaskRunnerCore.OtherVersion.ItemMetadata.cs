@@ -711,9 +711,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         field = du.ExternalSourceAssociatedFields[column];
 
-                        if (field == null || string.Compare(s8MOg.p.acz(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.ada(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.adb(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (field == null || string.Compare(s8MOg.p.acz(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.ada(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.adb(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             continue;
 
                         string value = row[column].ToString();
@@ -761,9 +761,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         field = du.ExternalSourceAssociatedFields[column];
 
-                        if (field == null || string.Compare(s8MOg.p.acz(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.ada(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.adb(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (field == null || string.Compare(s8MOg.p.acz(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.ada(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.adb(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             continue;
 
                         string value = row[column].ToString();
@@ -1010,7 +1010,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 value = value.Trim();
                                 System.DateTime date = System.Convert.ToDateTime(value);
                                 if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
-                                    && !string.Equals(field.ytPx1Z(), s8MOg.p.yv(), System.StringComparison.InvariantCultureIgnoreCase))
+                                    && !string.Equals(field.GetDisplayName(), s8MOg.p.yv(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     // Shifts the date back by dv.b3xyB() minutes; for example, if
                                     // it returns 60, then 10:00 becomes 09:00. This shift is not

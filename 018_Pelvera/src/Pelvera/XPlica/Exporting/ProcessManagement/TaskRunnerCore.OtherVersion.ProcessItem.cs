@@ -522,7 +522,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             // A null field value throws here, and the catch block then leaves
                             // sColumnValue empty.
@@ -555,7 +555,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 dTmp = dTmp.AddMinutes(-(sTargetList.b3xyB()));
                                 sColumnValue = dTmp.ToString(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxbbZ);
                                 break;
-                            } else if (item.ytPx1Z() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
+                            } else if (item.GetDisplayName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
                                 // When the separator is absent, LastIndexOf returns -1 and
                                 // Substring throws. The catch block then empties the value.
                                 sColumnValue = sColumnValue.Substring(0, sColumnValue.LastIndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.inTaZ));
@@ -582,7 +582,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             sColumnValue = s_spitemad.TqrxlZ()[item.GetInternalName()].ToString();
                             if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
@@ -606,7 +606,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 dTmp = dTmp.AddMinutes(-(sTargetList.b3xyB()));
                                 sColumnValue = dTmp.ToString(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxbbZ);
                                 break;
-                            } else if (item.ytPx1Z() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
+                            } else if (item.GetDisplayName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
                                 sColumnValue = sColumnValue.Substring(0, sColumnValue.LastIndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.inTaZ));
                                 break;
                             }
@@ -628,9 +628,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
-                            FindTargetColumnItem(item.ytPx1Z());
+                            FindTargetColumnItem(item.GetDisplayName());
                             break;
                         }
                     }
@@ -648,7 +648,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sTargetList.__nec6e1c77fb34b500939e1aa0() != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sTargetList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColItem = item;
                             break;
                         }

@@ -158,7 +158,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -168,7 +168,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -178,7 +178,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -188,7 +188,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -198,7 +198,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -208,7 +208,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -218,7 +218,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -228,7 +228,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -240,7 +240,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -250,7 +250,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -260,7 +260,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -270,7 +270,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -280,7 +280,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -290,7 +290,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -302,7 +302,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 eaListField in qw.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (string.Compare(eaListField.ytPx1Z(), metadataSettings.ReferenceColumn, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (string.Compare(eaListField.GetDisplayName(), metadataSettings.ReferenceColumn, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(eaListField);
                         }
@@ -332,7 +332,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // same field object must be passed for this to return true.
                 if (SG0O7 != null && SG0O7.Contains(field))
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.λ(), a.y.Ѕ(), field.ytPx1Z());
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.λ(), a.y.Ѕ(), field.GetDisplayName());
                     return true;
                 }
 
@@ -372,12 +372,12 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                                 // name, ignoring case. It also matches when its name, with one
                                 // fixed substring replaced, equals the trimmed column name. Only
                                 // the first matching field is used because of the break below.
-                                if (string.Compare(eaListField.ytPx1Z().Trim(), col.ColumnName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(eaListField.ytPx1Z().Replace(a.y.Ё(), a.y.Ђ()), col.ColumnName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                                if (string.Compare(eaListField.GetDisplayName().Trim(), col.ColumnName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(eaListField.GetDisplayName().Replace(a.y.Ё(), a.y.Ђ()), col.ColumnName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                                 {
                                     // FieldMap is keyed by the field's untrimmed name, and the
                                     // indexer overwrites. When two columns match the same field,
                                     // the single entry still points to that field.
-                                    qy[eaListField.ytPx1Z()] = eaListField;
+                                    qy[eaListField.GetDisplayName()] = eaListField;
                                     ra[col] = eaListField;
                                     // The folder and file tests are independent, so one column can
                                     // be in both IndependentColumns and DependentColumns. The
@@ -650,7 +650,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 else
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.λ(), a.y.ω(), string.Concat(field.ytPx1Z(), a.y.ϊ()));
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.λ(), a.y.ω(), string.Concat(field.GetDisplayName(), a.y.ϊ()));
                 }
             }
             catch (Exception ex)
