@@ -204,7 +204,7 @@ namespace DocumentImport
                                     // vy is set only when the parent has the rlHaW or
                                     // content-approval flag, so later approval handling runs only
                                     // on lists that need it.
-                                    if (targetSource.xmaZdZ().rlHaW()||targetSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                                    if (targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
                                         if (contentType != null && contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
                                             vy = targetSource;
@@ -332,11 +332,11 @@ namespace DocumentImport
                                 // Approval runs only on a forced template create into a list that
                                 // needs approval. Approval status 0 approves the item; any other
                                 // status leaves it unapproved.
-                                if ((targetSource.xmaZdZ().rlHaW()||targetSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                                if ((targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     && contentType!=null&&contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&xw!=null&&xw.dos
                                     && useTemplate && forceCreate) {
                                     bool approveItem = true;
-                                    if (targetSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a()) {
+                                    if (targetSource.GetList().__n1c5b1d8e326d96069b1abf1a()) {
                                         if ((int)approvalStatus == 0)
                                         {
                                             approveItem = true;
@@ -351,10 +351,10 @@ namespace DocumentImport
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
-                                        xw.auy(targetSource.xmaZdZ(),targetSource.xmaZdZ().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                        xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
                                     }
                                     targetSource.D9k1V();
-                                    xw.auy(targetSource.xmaZdZ(),targetSource.xmaZdZ().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                    xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
                                     RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
                                     UpsertRecord(targetSource.__na125081a0ea7a5c88b26f709(),sourcePath, StartTime, ExportFolder);
@@ -489,7 +489,7 @@ namespace DocumentImport
                 itemName = context.dna;
                 filePath = context.dnd;
                 fileItem = session as FileItem;
-                parentSet = fileItem.xmaZdZ();
+                parentSet = fileItem.GetList();
                 // When the file limit is reached, the item is logged and skipped, and
                 // EvalLimitReached records whether the evaluation restriction caused it.
                 if (!CanImportFiles)
@@ -717,7 +717,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && IndexFile(fileItem,string.Empty, "", itemId)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordItemWithSize(itemId, fileItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), 0);
+                                RecordItemWithSize(itemId, fileItem.GetList().__na125081a0ea7a5c88b26f709(), 0);
                             }
                             else {
                                 ApplyQuotedValue(ref fileItem,quoteValue);
@@ -731,7 +731,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordMissingItem(itemId, folderSource.xmaZdZ().__na125081a0ea7a5c88b26f709(), false);
+                                RecordMissingItem(itemId, folderSource.GetList().__na125081a0ea7a5c88b26f709(), false);
                             }
                             else {
                                 ProcessImportItem(outcome);

@@ -439,7 +439,7 @@ namespace DocumentImport
 
                         record.dmo = System.DateTime.Now;
                         WriteMainEntry(record);
-                        RecordFolderWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFolderWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                         return false;
                     }
 
@@ -475,7 +475,7 @@ namespace DocumentImport
                         }
 
                         WriteMainEntry(record);
-                        RecordFileWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                         return false;
                     }
 
@@ -510,7 +510,7 @@ namespace DocumentImport
                         }
 
                         WriteMainEntry(record);
-                        RecordFileWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                         return false;
                     }
 
@@ -622,7 +622,7 @@ namespace DocumentImport
                                 record.dmp = ruleMessage;
                                 record.dmo = System.DateTime.Now;
 
-                                RecordFileWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                                RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                             }
                             else
                             {
@@ -650,7 +650,7 @@ namespace DocumentImport
                                     }
                                 }
 
-                                RecordFolderWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                                RecordFolderWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                             }
 
                             WriteMainEntry(record);

@@ -298,14 +298,14 @@ namespace DocumentImport
                         {
                             // The file-level exclusion keeps permissions unless the second
                             // condition holds.
-                            if (vy.xmaZdZ().rlHaW() || vy.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                            if (vy.GetList().rlHaW() || vy.GetList().__n1c5b1d8e326d96069b1abf1a())
                             {
                                 bool keepPermissions = true;
-                                if (vy.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                                if (vy.GetList().__n1c5b1d8e326d96069b1abf1a())
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.auy(vy.xmaZdZ(), vy.xmaZdZ().__n75d6f53eed260574c386292f(), vy.RelativeUrl, keepPermissions, "");
+                                ExclusionRules.auy(vy.GetList(), vy.GetList().__n75d6f53eed260574c386292f(), vy.RelativeUrl, keepPermissions, "");
                                 ErrorMessage = vy.RelativeUrl;
                             }
                         }
@@ -726,9 +726,9 @@ namespace DocumentImport
                                 // second check, as in the file branch.
                                 if (vx != null && vx.xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    if (folderSource.xmaZdZ().rlHaW() || folderSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                                    if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        ExclusionRules.auy(folderSource.xmaZdZ(), folderSource.xmaZdZ().__n75d6f53eed260574c386292f(), folderSource.RelativeUrl, !folderSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a(), "");
+                                        ExclusionRules.auy(folderSource.GetList(), folderSource.GetList().__n75d6f53eed260574c386292f(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
                                         ErrorMessage = folderSource.RelativeUrl;
                                     }
                                 }

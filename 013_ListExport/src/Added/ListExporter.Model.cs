@@ -1,6 +1,6 @@
 // The program's own remote object model (hashed namespace) under the names the engine ListExporter (ExportJobBase
 // half) calls it by, over 032's SharePoint object model: the same meaning under the same hashed name on each class
-// (…a125… the url, …75d6… the id, …0fc5…/…d0fc… created/modified, …b51a… the version, xmaZdZ the list, GetWeb the
+// (…a125… the url, …75d6… the id, …0fc5…/…d0fc… created/modified, …b51a… the version, GetList the list, GetWeb the
 // web). Members of classes of the RemoteObjectModel project are extension methods here.
 using System;
 using System.Collections;
@@ -73,7 +73,7 @@ namespace __n9571a7e38acef1757c493517
         /// <summary>True where the document exists on the server (it has its dates).</summary>
         public bool __ncaf97de34d89f8a7e0b0c006() { return _file.Exists; }
         public bool IsExportable() { return _file.Exists; }
-        public ExportContext xmaZdZ() { return GetParentList(); }
+        public ExportContext GetList() { return GetParentList(); }
         public RemoteObjectType GetChangeType() { return RemoteObjectType.File; }
 
         /// <summary>The login part of a "login,email" or "id;#login" user value.</summary>
@@ -121,7 +121,7 @@ namespace __n9571a7e38acef1757c493517
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _item.TimeCreated; }
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _item.TimeModified; }
         public bool __ncaf97de34d89f8a7e0b0c006() { return _item.ID > 0; }
-        public ExportContext xmaZdZ() { return GetParentList(); }
+        public ExportContext GetList() { return GetParentList(); }
         public SPWeb GetParentWeb() { return _item.ParentWeb; }
         public RemoteObjectType GetChangeType() { return _item.ObjectType; }
     }
@@ -169,7 +169,7 @@ namespace __n9571a7e38acef1757c493517
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _folder.TimeCreated; }
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _folder.TimeModified; }
         public bool __ncaf97de34d89f8a7e0b0c006() { return _folder.Exists; }
-        public ExportContext xmaZdZ() { return GetContext(); }
+        public ExportContext GetList() { return GetContext(); }
         public ListNode GetWeb() { return new ListNode(_folder.ParentWeb); }
         public ExportItemInfo GetFolder() { return this; }
         /// <summary>The document set the folder is (null for a plain folder).</summary>

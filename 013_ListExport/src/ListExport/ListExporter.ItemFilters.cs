@@ -186,9 +186,9 @@ namespace ListExport
                         #endregion
 
                         #region Creating Item Folders
-                        // Items whose xmaZdZ() code is 108 never take the export path here; the
+                        // Items whose GetList() code is 108 never take the export path here; the
                         // else branch handles them as pages.
-                        if (isExportConditionSatisfied && spItem.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                        if (isExportConditionSatisfied && spItem.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                         {
                             if (_exportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems || ExportEnvironment.__n44743630dc4ac83e8f128480() != 1)
                             {
@@ -221,14 +221,14 @@ namespace ListExport
                         else
                         {
                             #region Community Page export
-                            if (spItem.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                            if (spItem.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                             {
                                 string sPPageFolderPath = this.itemAppendedPath;
                                 // The appended path is briefly cut back to its parent so the row
                                 // removal is keyed on the parent folder, and it is restored just
                                 // after.
                                 this.itemAppendedPath = sPPageFolderPath.Substring(0, sPPageFolderPath.LastIndexOf(StringTable.π()));
-                                RemoveItemRow(spItem.xmaZdZ().__na125081a0ea7a5c88b26f709());
+                                RemoveItemRow(spItem.GetList().__na125081a0ea7a5c88b26f709());
                                 this.itemAppendedPath = sPPageFolderPath;
                             }
 
@@ -243,7 +243,7 @@ namespace ListExport
                                 this.itemExportStatus = StringTable.ReadText314();
                                 this.itemStatusDetail = JoinPath(StringTable.ReadText315(), this.searchQuery);
                                 this.itemStatusCode = -4;
-                                this.assetFile = string.Concat(StringTable.ReadText316(), spItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), StringTable.ReadText317());
+                                this.assetFile = string.Concat(StringTable.ReadText316(), spItem.GetList().__na125081a0ea7a5c88b26f709(), StringTable.ReadText317());
                                 this.assetFileCount = 0;
                             }
                             // An empty status here means neither the search branch nor any step

@@ -63,7 +63,7 @@ namespace ListExport
                     // The GUID is wrapped in braces and the braces are then trimmed, so the
                     // directory name is the bare GUID text. The directory is created before the
                     // two RequestManager calls, which receive paths inside it.
-                    string module = System.IO.Path.Combine(qs, $"{{{item.xmaZdZ().__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
+                    string module = System.IO.Path.Combine(qs, $"{{{item.GetList().__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
 
                     if (!Directory.Exists(module))
                     {
@@ -201,9 +201,9 @@ namespace ListExport
                             #endregion
                         }
 
-                        // Entries whose xmaZdZ type code is 108 always take the else branch, even
+                        // Entries whose GetList type code is 108 always take the else branch, even
                         // when UseDefaults is true.
-                        if (UseDefaults && item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                        if (UseDefaults && item.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                         {
                             if (ExportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                             {
@@ -229,14 +229,14 @@ namespace ListExport
                         }
                         else
                         {
-                            if (item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                            if (item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                             {
                                 // hk is shortened to its parent path only for the RemoveItemRow
                                 // call and is then restored. The restore must stay after the call,
                                 // because later status writes read hk.
                                 var previousLocation = hk;
                                 hk = hk.Substring(0, hk.LastIndexOf(a.ExportStrings.ι()));
-                                RemoveItemRow(item.xmaZdZ().__na125081a0ea7a5c88b26f709());
+                                RemoveItemRow(item.GetList().__na125081a0ea7a5c88b26f709());
                                 hk = previousLocation;
                             }
 
@@ -250,7 +250,7 @@ namespace ListExport
                                 lastResponse = a.ExportStrings.azg();
                                 xmw2z = AppendPathSegment(a.ExportStrings.azh(), ConditionText);
                                 bWxRE = -4;
-                                hz = a.ExportStrings.azi() + item.xmaZdZ().__na125081a0ea7a5c88b26f709() + a.ExportStrings.azj();
+                                hz = a.ExportStrings.azi() + item.GetList().__na125081a0ea7a5c88b26f709() + a.ExportStrings.azj();
                                 io = 0;
                             }
 

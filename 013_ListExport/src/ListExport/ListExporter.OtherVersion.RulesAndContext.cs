@@ -597,9 +597,9 @@ namespace ListExport
                     Author = lstProperty.__na9ab47c819acd40444456dc7();
                     ModifiedBy = lstProperty.__n4c7869d08b6753c8fb8f4e0c();
                     ItemNumber = lstProperty.__naca6d4e37debfe7d592652fd();
-                    ParentItemId = lstProperty.xmaZdZ().BYp5WZ();
-                    ListId = lstProperty.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
-                    WebId = lstProperty.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
+                    ParentItemId = lstProperty.GetList().BYp5WZ();
+                    ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
                     ItemUrl = lstProperty.__n35486bd99d56c30be7b46863();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                     ItemPath = lstProperty.wnHs5Z();
@@ -634,11 +634,11 @@ namespace ListExport
                 // The parent's path length is cut off the front to get the path relative to the
                 // list. The depth is counted from that value before RelativePath is overwritten
                 // two lines below.
-                RelativePath = folderProperty.__na125081a0ea7a5c88b26f709().Remove(0, folderProperty.xmaZdZ().__na125081a0ea7a5c88b26f709().Length);
+                RelativePath = folderProperty.__na125081a0ea7a5c88b26f709().Remove(0, folderProperty.GetList().__na125081a0ea7a5c88b26f709().Length);
                 FolderUrl = folderProperty.RelativeUrl;
                 ItemUrl = folderProperty.__nd8854e557838932bfe799d76().RelativeUrl;
-                ParentItemId = folderProperty.xmaZdZ().BYp5WZ();
-                RelativeUrl2 = folderProperty.xmaZdZ().__n3a21fcf66279c01ec0056d00();
+                ParentItemId = folderProperty.GetList().BYp5WZ();
+                RelativeUrl2 = folderProperty.GetList().__n3a21fcf66279c01ec0056d00();
                 FolderDepth = CountPathDepth(RelativePath);
                 RelativePath = folderProperty.__n67ac09b0dd1dbc46bcbe3dee();
                 FolderContentType = folderProperty.wnHs5Z();
@@ -693,9 +693,9 @@ namespace ListExport
                     }
                     Author = lstProperty.__na9ab47c819acd40444456dc7();
                     ModifiedBy = lstProperty.__n4c7869d08b6753c8fb8f4e0c();
-                    ParentItemId = lstProperty.xmaZdZ().BYp5WZ();
-                    ListId = lstProperty.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
-                    WebId = lstProperty.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
+                    ParentItemId = lstProperty.GetList().BYp5WZ();
+                    ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
                     ItemUrl = lstProperty.__n35486bd99d56c30be7b46863();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                     ItemPath = lstProperty.wnHs5Z();
@@ -779,7 +779,7 @@ namespace ListExport
                             }
                             dictFolderProps.Add(objMetaHeader.GetDisplayName(), xElement.InnerText);
                         }
-                        WriteItemExport(folderProperty.xmaZdZ(), folderProperty.TqrxlZ(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
+                        WriteItemExport(folderProperty.GetList(), folderProperty.TqrxlZ(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
                         dictFolderProps.Clear();
                     }
                     if (ExportSettings.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
@@ -822,13 +822,13 @@ namespace ListExport
             DateTime dtVal = DateTime.Now;
             try
             {
-                if (string.IsNullOrEmpty(string.Concat(listitemProperties.xmaZdZ().WUN5p().ToString(), ExportStrings.agf(), listitemProperties.xmaZdZ().__n44426c2bec2fe5b543838c49().ToString()).Trim()))
+                if (string.IsNullOrEmpty(string.Concat(listitemProperties.GetList().WUN5p().ToString(), ExportStrings.agf(), listitemProperties.GetList().__n44426c2bec2fe5b543838c49().ToString()).Trim()))
                 {
                     dtVal = DateTime.Parse(strDateTime, CultureInfo.InvariantCulture);
                 }
                 else
                 {
-                    dtVal = DateTime.ParseExact(strDateTime, string.Concat(listitemProperties.xmaZdZ().WUN5p().ToString(), ExportStrings.agf(), listitemProperties.xmaZdZ().__n44426c2bec2fe5b543838c49().ToString()), CultureInfo.InvariantCulture);
+                    dtVal = DateTime.ParseExact(strDateTime, string.Concat(listitemProperties.GetList().WUN5p().ToString(), ExportStrings.agf(), listitemProperties.GetList().__n44426c2bec2fe5b543838c49().ToString()), CultureInfo.InvariantCulture);
                 }
                 // Index 0 is left empty so that months 1 to 12 index the array directly.
                 string[] arrMonths = new string[]
@@ -861,7 +861,7 @@ namespace ListExport
                     + ExportStrings.bpq()
                     + dtVal.ToString(ExportStrings.bps())
                     + ExportStrings.bpt();
-                CultureInfo CI = new CultureInfo(listitemProperties.xmaZdZ().__n1d5807abc8184973b577bed1(), false);
+                CultureInfo CI = new CultureInfo(listitemProperties.GetList().__n1d5807abc8184973b577bed1(), false);
                 // When the rebuilt text does not parse, dtVal keeps the first parse.
                 DateTime dtParsed;
                 if (DateTime.TryParse(strDateTime, CI, DateTimeStyles.AssumeUniversal, out dtParsed))

@@ -125,7 +125,7 @@ namespace ListExport
                                     {
 
                                         __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
-                                        this.pv.drDtpZ = folderRecord.xmaZdZ();
+                                        this.pv.drDtpZ = folderRecord.GetList();
                                         this.pv.ppyWz = this.pv.drDtpZ.GetWeb();
                                         this.pv.KSsPu = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
                                         // This overwrites the value set just above, so KSsPu ends
@@ -135,14 +135,14 @@ namespace ListExport
                                     else if (objectType == RemoteObjectType.Item)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
-                                        this.pv.drDtpZ = itemInfo.xmaZdZ();
+                                        this.pv.drDtpZ = itemInfo.GetList();
                                         this.pv.ppyWz = itemInfo.GetWeb();
                                         this.pv.KSsPu = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
-                                        this.pv.drDtpZ = page.xmaZdZ();
+                                        this.pv.drDtpZ = page.GetList();
                                         this.pv.ppyWz = this.pv.drDtpZ.GetWeb();
                                         this.pv.KSsPu = page.__na125081a0ea7a5c88b26f709();
                                     }
@@ -252,7 +252,7 @@ namespace ListExport
                     if (!string.IsNullOrEmpty(owner.he.FileOptions.AlternateFileName))
                     {
                         tagName = owner.he.FileOptions.AlternateFileName;
-                        tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.xmaZdZ().BYp5WZ());
+                        tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.GetList().BYp5WZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt2212Len22(), System.DateTime.Now.ToString(StringTable.ReadStringAt14974Len30()));
                         tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.he.PF7lmZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt11708Len26(), sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString(StringTable.ReadStringAt14974Len30()));

@@ -81,8 +81,6 @@ namespace ExportApi
 
         public ExportOptions GetSource() => GetList();
 
-        public ExportOptions xmaZdZ() => GetList();
-
         public bool IsFolder() => Target.IsFolder;
 
         public Task<string> GetUrlAsync() => Target.ServerRelativeUrl;

@@ -77,7 +77,7 @@ namespace ExportTasks
                 // fallback download.
                 string serverRelativePath = qx.__n35486bd99d56c30be7b46863();
                 string fileName = qx.RpBinZ();
-                string libraryPath = qy.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
+                string libraryPath = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 string localFilePath = Path.Combine(_DestinationFolder, fileName);
                 bool isActionRequired = true;
 
@@ -227,7 +227,7 @@ namespace ExportTasks
             catch (Exception ex)
             {
                 // The error log itself blocks on an async call through .Result.
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.xmaZdZ().__n3a21fcf66279c01ec0056d00().Result, ex.Message });
+                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.GetList().__n3a21fcf66279c01ec0056d00().Result, ex.Message });
             }
         }
  
@@ -468,7 +468,7 @@ namespace ExportTasks
             try
             {
                 string method = StringTable.н();
-                string siteUrl = qy.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
+                string siteUrl = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 fileUrl = new Uri(new Uri(siteUrl), qx.__n35486bd99d56c30be7b46863()).OriginalString;
                 // Decoding before taking the substring means the relative path handed to the
                 // legacy call holds unescaped characters.

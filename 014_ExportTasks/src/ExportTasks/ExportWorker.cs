@@ -56,7 +56,7 @@ namespace ExportTasks
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.HvrGvZ.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = zp.x4GjlZ();
-                    string webUrl = zo.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
+                    string webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                     string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
                     // Without an item path the version is marked failed and the method returns
                     // before the SQLite record, the action log and the statistics are written, so
@@ -80,7 +80,7 @@ namespace ExportTasks
                         task.VersionMap.Add(zp.__n75d6f53eed260574c386292f().ToString(), zp.xWEF7());
                         if (SharePointListExporter.TaskSettings.FileOptions.ExportPhysicalFile)
                         {
-                            if (zo.xmaZdZ().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
+                            if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
                             {
                                 await ResolveTargetPathAsync();
                             }
@@ -92,7 +92,7 @@ namespace ExportTasks
                         }
                         else
                         {
-                            if (zo.xmaZdZ().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
+                            if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
                             {
                                 // When physical files are not exported, library versions still
                                 // count toward the session tally even though nothing is written.
@@ -225,7 +225,7 @@ namespace ExportTasks
                 // This assumes itemPath starts with the list's root path. The rest after it,
                 // without leading or trailing '/', is the path inside the list. .Result blocks
                 // until the root path is available.
-                string relativePath = itemPath.Substring(zo.xmaZdZ().__n3a21fcf66279c01ec0056d00().Result.Length).Trim(new char[1] { '/' });
+                string relativePath = itemPath.Substring(zo.GetList().__n3a21fcf66279c01ec0056d00().Result.Length).Trim(new char[1] { '/' });
                 string subFolder = string.Empty;
                 // subFolder keeps only the part before the last separator, which drops the file
                 // name. A path with no separator yields no subfolder.
@@ -550,7 +550,7 @@ namespace ExportTasks
             string itemPath = string.Empty;
             try
             {
-                webUrl = zo.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863();
+                webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 itemPath = await zo.__n3a21fcf66279c01ec0056d00();
                 string version = zp.xWEF7();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
@@ -746,7 +746,7 @@ namespace ExportTasks
                 {
                     LocalPath = zp.xWEF7(),
                     ServerUrl = StringTable.Σ(),
-                    FolderName = ((zo.xmaZdZ().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
+                    FolderName = ((zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
                 };
                 task.ActionItems.Add(pathEntry);
             }

@@ -64,7 +64,7 @@ namespace ExportTasks
                     System.Threading.Interlocked.Increment(ref this.ti.crz.ErrorCount);
                 }
                 
-                System.Uri siteUri = new System.Uri(this.tf.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863());
+                System.Uri siteUri = new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863());
                 string folderUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
                 this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(siteUri, folderUrl);
                 this.Author = ExportApi.ExportFile.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
@@ -122,7 +122,7 @@ namespace ExportTasks
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
                         // that escaped characters match the stored KSsPu value.
-                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.tf.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
+                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
                         // Only the one selected top-level folder passes. Any other folder is
                         // counted as skipped and is not exported.
                         if (this.Settings.CurrentItem.KSsPu != relativeWebUrl)
@@ -138,7 +138,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        if((await this.tf.xmaZdZ().__n3a21fcf66279c01ec0056d00()) != relativeWebUrl)
+                        if((await this.tf.GetList().__n3a21fcf66279c01ec0056d00()) != relativeWebUrl)
                         {
                             this.ResultInfo.bWxRE = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
@@ -270,7 +270,7 @@ namespace ExportTasks
                 );
 
                 string rootWeb = await this.tf.__n3a21fcf66279c01ec0056d00();
-                string parentWeb = await this.tf.xmaZdZ().__n3a21fcf66279c01ec0056d00();
+                string parentWeb = await this.tf.GetList().__n3a21fcf66279c01ec0056d00();
                 
                 // Both URLs are required because the folder path is derived from their difference.
                 // A blank one fails the item before any directory is created.

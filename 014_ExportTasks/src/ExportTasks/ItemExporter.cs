@@ -364,7 +364,7 @@ namespace ExportTasks
 			try
 			{
 				string itemUrl = (await session.__n3a21fcf66279c01ec0056d00());
-				string listUrl = (await session.xmaZdZ().__n3a21fcf66279c01ec0056d00());
+				string listUrl = (await session.GetList().__n3a21fcf66279c01ec0056d00());
 				// Strips the list URL so only the path inside the list remains.
 				string relativePath = itemUrl.Replace(listUrl, "").Trim('/');
 
@@ -403,12 +403,12 @@ namespace ExportTasks
 			{
 				using (var lists = new Pelvera.SharePoint.Core.ListManagement.Lists(version))
 				{
-					lists.Url = string.Concat(session.xmaZdZ().GetWeb().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
+					lists.Url = string.Concat(session.GetList().GetWeb().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
 
 					#region "-- Get File Version From Server --"
-					if(session.xmaZdZ() != null)
+					if(session.GetList() != null)
 					{
-						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), listUrl, StringTable.ReadText006());
+						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, StringTable.ReadText006());
 
 						foreach (XmlElement versionElement in versionNodes.ChildNodes)
 						{
@@ -423,7 +423,7 @@ namespace ExportTasks
 						}
 
 						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.xmaZdZ().BYp5WZ(), StringTable.DecodeAt2422Len46());
+							StringTable.ReadText010(), session.GetList().BYp5WZ(), StringTable.DecodeAt2422Len46());
 
 						// Columns are fetched in parallel, up to twice the processor count, each
 						// with its own server call.
@@ -438,7 +438,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
+					StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
 			}
 
 			return batch;
@@ -464,7 +464,7 @@ namespace ExportTasks
 					fieldAttribute = StringTable.ReadText005();
 				}
 
-				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
+				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
 				if (fieldVersions == null)
 				{
 					return;
@@ -485,7 +485,7 @@ namespace ExportTasks
 					catch (Exception ex)
 					{
 						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.xmaZdZ().BYp5WZ(), column.GetDisplayName(), ex.Message);
+							StringTable.ReadText010(), session.GetList().BYp5WZ(), column.GetDisplayName(), ex.Message);
 					}
 
 					// Advanced for every file version; AddVersionFieldAsync decrements it when the
@@ -498,19 +498,19 @@ namespace ExportTasks
 			catch (SoapException ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(ex.Detail != null ? ex.Detail.OuterXml : string.Empty), ex.Message);
 			}
 			catch (Exception ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
 
 				if (ex.InnerException != null)
 				{
 					var innerException = ex.InnerException;
 					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(innerException?.Message ?? StringTable.ReadText014()));
 				}
 			}
@@ -532,13 +532,13 @@ namespace ExportTasks
 				}
 
 				#region "-- Conversion FileModified Time To UTC Time --"
-				TimeZoneInfo timeZone = await session.xmaZdZ().GetWeb().b3xyB();
+				TimeZoneInfo timeZone = await session.GetList().GetWeb().b3xyB();
 
 				// Falls back to a system zone whose display name equals the site's zone name,
 				// ignoring case. With no match the date is written unconverted.
 				if (timeZone == null)
 				{
-					string timeZoneName = await session.xmaZdZ().GetWeb().nhBibZ();
+					string timeZoneName = await session.GetList().GetWeb().nhBibZ();
 					System.Collections.ObjectModel.ReadOnlyCollection<TimeZoneInfo> systemTimeZones = TimeZoneInfo.GetSystemTimeZones();
 					if (!string.IsNullOrWhiteSpace(timeZoneName))
 					{
@@ -634,10 +634,10 @@ namespace ExportTasks
 								{
 									if (fieldVersion.Attributes[fieldAttribute] != null)
 									{
-										var timeZone = await session.xmaZdZ().GetWeb().b3xyB();
+										var timeZone = await session.GetList().GetWeb().b3xyB();
 
 										#region "-- Conversion FileModified Time To UTC Time --"
-										var timeZoneName = await session.xmaZdZ().GetWeb().nhBibZ();
+										var timeZoneName = await session.GetList().GetWeb().nhBibZ();
 
 										record.FolderName = MetadataResolver.Create(fieldKey, fieldVersion.Attributes[fieldAttribute].Value, timeZoneId, timeZone,
 											timeZoneName, exporter.IdByTitle, exporter.ItemsById, exportTask.LogId).Resolve();
@@ -690,7 +690,7 @@ namespace ExportTasks
 				this.spreadsheetWriter = new SpreadsheetWriter2(metadataFile);
 
 				this.metadataWriter = ExportSession.lq(metadataFile, SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat, spreadsheetWriter, exportTask.ItemName,
-					exportTask.Item.xmaZdZ());
+					exportTask.Item.GetList());
 			}
 			catch (Exception ex)
 			{
@@ -1029,12 +1029,12 @@ namespace ExportTasks
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.xmaZdZ().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
+						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
 							ex.Message);
 					}
 				}
 
-				var contentItems = await session.xmaZdZ().__nbdad10256f4eaa36bf307de3();
+				var contentItems = await session.GetList().__nbdad10256f4eaa36bf307de3();
 
 				if (!string.IsNullOrEmpty(permissionName))
 				{

@@ -904,7 +904,7 @@ namespace Encryption
 					{
 						// An empty string is passed here where TryAddOrUpdateListItem passes the
 						// item's own reference.
-						string result = atl.AddOrUpdateListItem(item.xmaZdZ().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), string.Empty, updateVersion, item.Lysq0Z(string.Empty), updateDetails);
+						string result = atl.AddOrUpdateListItem(item.GetList().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), string.Empty, updateVersion, item.Lysq0Z(string.Empty), updateDetails);
 
 						// A non-empty result is the server's id. It is stored on the item with a
 						// prefix, and an empty result is only logged.
@@ -983,7 +983,7 @@ namespace Encryption
 					{
 						// The returned id is discarded, and only the absence of an exception
 						// counts as success.
-						atl.AddOrUpdateListItem(item.xmaZdZ().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), item.__na125081a0ea7a5c88b26f709(), updateVersion, item.q132Z(string.Empty), updateDetails);
+						atl.AddOrUpdateListItem(item.GetList().__na125081a0ea7a5c88b26f709(), item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(), item.__na125081a0ea7a5c88b26f709(), updateVersion, item.q132Z(string.Empty), updateDetails);
 						result = true;
 					}
 					catch (Exception ex)
@@ -1020,7 +1020,7 @@ namespace Encryption
 					try
 					{
 						// Targets the item by its id instead of by its reference.
-						atl.UpdateListItemByID(item.xmaZdZ().__na125081a0ea7a5c88b26f709(), item.__n75d6f53eed260574c386292f(), updateVersion, item.q132Z(string.Empty));
+						atl.UpdateListItemByID(item.GetList().__na125081a0ea7a5c88b26f709(), item.__n75d6f53eed260574c386292f(), updateVersion, item.q132Z(string.Empty));
 					}
 					catch (Exception ex)
 					{

@@ -894,7 +894,7 @@ namespace ListUpdaterEngine
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
 						__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;	
-						folder = item.xmaZdZ().TsD6oZ();					
+						folder = item.GetList().TsD6oZ();					
 					    fi = folder.__na125081a0ea7a5c88b26f709();
             }
 

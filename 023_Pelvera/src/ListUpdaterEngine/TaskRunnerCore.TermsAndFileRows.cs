@@ -39,7 +39,7 @@ namespace ListUpdaterEngine
 					string termGuid = spWeb.KQ05a();
 					bool canContinue = true;//Condition to break the loop
 					bool hasInvalidChars = false;
-					int lcid = spWeb.xmaZdZ().__nc42249396cb3145d78cca72c();
+					int lcid = spWeb.GetList().__nc42249396cb3145d78cca72c();
 					try
 					{
 						// Any segment with one of these characters rejects the whole value before

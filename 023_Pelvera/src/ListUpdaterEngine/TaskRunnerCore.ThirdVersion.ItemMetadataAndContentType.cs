@@ -264,9 +264,9 @@ namespace ListUpdaterEngine {
                     }
                 }
             }
-            // ht is called unless xmaZdZ's value is exactly 1, in which case hs is called. Both
+            // ht is called unless GetList's value is exactly 1, in which case hs is called. Both
             // get the same progress step.
-            if ((item.xmaZdZ().__n44743630dc4ac83e8f128480() != 1))
+            if ((item.GetList().__n44743630dc4ac83e8f128480() != 1))
             {
                 this.ht(item, progressStep);
             }

@@ -319,7 +319,7 @@ namespace ListUpdaterEngine {
                 string parentId = field.KQ05a();
                 bool canCreate = true;
                 bool hasInvalidChars = false;
-                int lcid = field.xmaZdZ().__nc42249396cb3145d78cca72c();
+                int lcid = field.GetList().__nc42249396cb3145d78cca72c();
                 try {
                     foreach (string part in parts) {
                         // Any part containing one of these characters rejects the whole path

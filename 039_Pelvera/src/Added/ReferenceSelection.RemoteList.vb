@@ -68,7 +68,7 @@ Namespace ReferenceSelection
             Return listData
         End Function
 
-        Public Function xmaZdZ() As ListDataResult
+        Public Function GetList() As ListDataResult
             Return listData
         End Function
     End Class

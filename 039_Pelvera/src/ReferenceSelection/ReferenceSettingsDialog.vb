@@ -469,7 +469,7 @@ Partial Public Class ReferenceSettingsDialog
                     Me.drDtpZ = CType(response, ListDataResult)
                 Case RemoteObjectType.Form
                     Me.SWwCbZ = CType(response, RemoteListResultWithFields)
-                    Me.drDtpZ = Me.SWwCbZ.xmaZdZ()
+                    Me.drDtpZ = Me.SWwCbZ.GetList()
                 Case Else
                     MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
                                     AppHost.eWkNW().ProductName, _

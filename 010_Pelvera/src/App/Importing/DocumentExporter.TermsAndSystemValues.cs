@@ -28,7 +28,7 @@ namespace App.Importing
                 var currentTermId = termCache.KQ05a();
                 var hasValidTermName = true;
                 var isInvalidTermLabel = false;
-                var lcid = termCache.xmaZdZ().__nc42249396cb3145d78cca72c();
+                var lcid = termCache.GetList().__nc42249396cb3145d78cca72c();
 
                 try
                 {

@@ -390,7 +390,7 @@ namespace App.Importing
 				spCtxFullPath = spCtxObject.Title;
 				spCtxValue = spCtxObject.Mode;
 				webObj = currentMigObject as __n9571a7e38acef1757c493517.ContentFile;
-				identity = webObj.xmaZdZ();
+				identity = webObj.GetList();
 				// When file import is disallowed, the method returns early. This return also skips
 				// the progress report and the disposal further down.
 				if (!CanImportFiles)
@@ -627,7 +627,7 @@ namespace App.Importing
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountMigratedItem(itemId, webObj.xmaZdZ().__na125081a0ea7a5c88b26f709(), 0);
+								CountMigratedItem(itemId, webObj.GetList().__na125081a0ea7a5c88b26f709(), 0);
 							}
 							else
 							{
@@ -645,7 +645,7 @@ namespace App.Importing
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountFailedItem(itemId, lstObj.xmaZdZ().__na125081a0ea7a5c88b26f709(), false);
+								CountFailedItem(itemId, lstObj.GetList().__na125081a0ea7a5c88b26f709(), false);
 							}
 							else
 							{
@@ -721,7 +721,7 @@ namespace App.Importing
 				if (typeof(__n9571a7e38acef1757c493517.ContentFile).Equals(migObj.Envelope.GetType()))
 				{
 					webObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentFile;
-					identity = webObj.xmaZdZ();
+					identity = webObj.GetList();
 					strVl = Export.Data.ImportMessages.bog();
 					// Column index 7 of the source rows is read directly. If the array has fewer
 					// than 8 entries, this throws and the outer catch sets priority -15.
@@ -812,7 +812,7 @@ namespace App.Importing
 				else if (typeof(__n9571a7e38acef1757c493517.ContentItem).Equals(migObj.Envelope.GetType()))
 				{
 					lstObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentItem;
-					identity = lstObj.xmaZdZ();
+					identity = lstObj.GetList();
 					strVl = Export.Data.ImportMessages.bol();
 					if (!lstObj.__ncaf97de34d89f8a7e0b0c006())
 					{

@@ -26,9 +26,9 @@ namespace App.Migration
                     // not run at the same time.
                     dw = Strings.chb();
                     XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.xmaZdZ().__na125081a0ea7a5c88b26f709();
+                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
                     ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.xmaZdZ().__na125081a0ea7a5c88b26f709();
+                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
 
                     
                     // Runs after the fields above are set, since it may read them.
@@ -98,9 +98,9 @@ namespace App.Migration
                     
                     dw = Strings.cgz();
                     XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.xmaZdZ().__na125081a0ea7a5c88b26f709();
+                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
                     ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.xmaZdZ().__na125081a0ea7a5c88b26f709();
+                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
 
                     eaBt();
 
@@ -163,9 +163,9 @@ namespace App.Migration
                     
                     dw = Strings.cgx();
                     XPmaEZ = source.__na125081a0ea7a5c88b26f709();
-                    dy = source.xmaZdZ().__na125081a0ea7a5c88b26f709();
+                    dy = source.GetList().__na125081a0ea7a5c88b26f709();
                     ea = target.__na125081a0ea7a5c88b26f709();
-                    eb = target.xmaZdZ().__na125081a0ea7a5c88b26f709();
+                    eb = target.GetList().__na125081a0ea7a5c88b26f709();
 
                     eaBt();
 

@@ -463,8 +463,8 @@ namespace App.Migration
                     // and k5DmO is set.
                     if (k5DmO && ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
-                        && (object)documentFile != null && (object)targetFile != null && documentFile.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
-                        && targetFile.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && targetFile.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
                         && (object)documentFile.__n0e1977c003de40bf4804af25() != null && (object)targetFile.__n0e1977c003de40bf4804af25() != null
                         && jv != null && !jv.ContainsKey(targetFile.__n0e1977c003de40bf4804af25()))
                     {
@@ -521,8 +521,8 @@ namespace App.Migration
                                     if (System.Linq.Enumerable.Count<MigrationGroup>(matches) == 0)
                                     {
                                         MigrationGroup newGroup = new MigrationGroup();
-                                        newGroup.dwj = documentFile.xmaZdZ();
-                                        newGroup.dwi = targetFile.xmaZdZ();
+                                        newGroup.dwj = documentFile.GetList();
+                                        newGroup.dwi = targetFile.GetList();
                                         newGroup.dwn.Add(record);
                                         ng6c6.Add(newGroup);
                                     }

@@ -54,18 +54,18 @@ namespace Pelvera.SPListX.Exporting
                     createdByName = listMetadataDocument.__na9ab47c819acd40444456dc7();
                     modifiedByName = listMetadataDocument.__n4c7869d08b6753c8fb8f4e0c();
                     fileSize = listMetadataDocument.__naca6d4e37debfe7d592652fd();
-                    listTitle = listMetadataDocument.xmaZdZ().BYp5WZ();
+                    listTitle = listMetadataDocument.GetList().BYp5WZ();
                     listTemplateId =
-                        listMetadataDocument.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
+                        listMetadataDocument.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
                     listBaseType =
-                        listMetadataDocument.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
+                        listMetadataDocument.GetList().__n44743630dc4ac83e8f128480().ToString();
                     // Removing the list's path length from the front turns the document path into
                     // a path relative to its list. For example "/sites/a/Docs/f/x.docx" minus
                     // "/sites/a/Docs" gives "/f/x.docx". Remove throws if the list path is longer
                     // than the document path, and the catch block then logs it.
                     relativePath =
                         listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0,
-                                                             listMetadataDocument.xmaZdZ().
+                                                             listMetadataDocument.GetList().
                                                                  __na125081a0ea7a5c88b26f709().
                                                                  Length);
                     parentRelativeUrl = listMetadataDocument.__nd8854e557838932bfe799d76().RelativeUrl;
@@ -129,10 +129,10 @@ namespace Pelvera.SPListX.Exporting
                                               fileName.Length - (fileName.LastIndexOf('.') + 1));
                     createdByName = listMetadataDocument.__na9ab47c819acd40444456dc7();
                     modifiedByName = listMetadataDocument.__n4c7869d08b6753c8fb8f4e0c();
-                    listTitle = listMetadataDocument.xmaZdZ().BYp5WZ();
-                    listTemplateId = listMetadataDocument.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
-                    listBaseType = listMetadataDocument.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
-                    relativePath = listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0, listMetadataDocument.xmaZdZ().__na125081a0ea7a5c88b26f709().Length);
+                    listTitle = listMetadataDocument.GetList().BYp5WZ();
+                    listTemplateId = listMetadataDocument.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listBaseType = listMetadataDocument.GetList().__n44743630dc4ac83e8f128480().ToString();
+                    relativePath = listMetadataDocument.__na125081a0ea7a5c88b26f709().Remove(0, listMetadataDocument.GetList().__na125081a0ea7a5c88b26f709().Length);
                     parentRelativeUrl = listMetadataDocument.__nd8854e557838932bfe799d76().RelativeUrl;
 
                         if (listMetadataDocument.nQbPw().Contains(b.ar.μ()))
@@ -207,12 +207,12 @@ namespace Pelvera.SPListX.Exporting
                 // This is the site path with the parent path prefix removed. The depth is computed
                 // from this relative path, not from the full URL.
                 siteRelativePath = sites.__na125081a0ea7a5c88b26f709().Remove(0,
-                                                           sites.xmaZdZ().__na125081a0ea7a5c88b26f709()
+                                                           sites.GetList().__na125081a0ea7a5c88b26f709()
                                                                 .Length);
                 siteRelativeUrl = sites.RelativeUrl;
                 relativePath = sites.__nd8854e557838932bfe799d76().RelativeUrl;
-                listTitle = sites.xmaZdZ().BYp5WZ();
-                parentRelativeUrl = sites.xmaZdZ().__n3a21fcf66279c01ec0056d00();
+                listTitle = sites.GetList().BYp5WZ();
+                parentRelativeUrl = sites.GetList().__n3a21fcf66279c01ec0056d00();
                 siteDepth = GetPathDepth(siteRelativePath);
 
                 if (sites.nQbPw().Contains(b.ar.μ()))

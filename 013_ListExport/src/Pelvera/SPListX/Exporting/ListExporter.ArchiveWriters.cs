@@ -226,7 +226,7 @@ namespace Pelvera.SPListX.Exporting {
                         // Each call makes a fresh GUID, so two names built from the same pattern
                         // never match.
                         result = result.Replace("$GUID", Guid.NewGuid().ToString("N"));
-                        result = result.Replace("$UniqueId", sourceFileInstance.xmaZdZ().BYp5WZ());
+                        result = result.Replace("$UniqueId", sourceFileInstance.GetList().BYp5WZ());
                         result = result.Replace("$CreatedDate", sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString("dd-MM-yyyy"));
                         result = result.Replace("$ModifiedDate", sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString("dd-MM-yyyy"));
                         result = result.Replace("$FileName", to.DBT0IZ(sourceFileInstance.nQbPw()));
@@ -847,7 +847,7 @@ namespace Pelvera.SPListX.Exporting {
                     {
                         tagToReplace = this.owner.hw.FileOptions.AlternateFileName;
 
-                        tagToReplace = tagToReplace.Replace("$UniqueId", sourceFileInstance.xmaZdZ().BYp5WZ());
+                        tagToReplace = tagToReplace.Replace("$UniqueId", sourceFileInstance.GetList().BYp5WZ());
 
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());
@@ -1033,7 +1033,7 @@ namespace Pelvera.SPListX.Exporting {
                     {
                         tagToReplace = this.owner.hw.FileOptions.AlternateFileName;
 
-                        tagToReplace = tagToReplace.Replace("$UniqueId", sourceAttachmentInstance.xmaZdZ().BYp5WZ());
+                        tagToReplace = tagToReplace.Replace("$UniqueId", sourceAttachmentInstance.GetList().BYp5WZ());
                         tagToReplace = tagToReplace.Replace("$ParentItemId", sourceAttachmentInstance.GetWeb().BYp5WZ());
                         tagToReplace = tagToReplace.Replace("$ExportedDate", System.DateTime.Now.ToString("dd-MM-yyyy"));
                         tagToReplace = tagToReplace.Replace("$JobID", this.owner.hw.PF7lmZ());

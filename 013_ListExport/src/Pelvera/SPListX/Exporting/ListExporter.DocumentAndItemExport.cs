@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
                                                             if (permissionTask != null)
                                                                 jh = permissionTask.Result;
 
-                                                            jf += pl(version.zer9I().xmaZdZ(), version.zer9I().TqrxlZ(),
+                                                            jf += pl(version.zer9I().GetList(), version.zer9I().TqrxlZ(),
                                                                     version.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(),
                                                                     versionPath, jobId, false, null);
                                                         }
@@ -473,7 +473,7 @@ namespace Pelvera.SPListX.Exporting
                                                     if (permissionTask != null)
                                                         jh = permissionTask.Result;
 
-                                                jf+= pl(file.xmaZdZ(), file.TqrxlZ(),
+                                                jf+= pl(file.GetList(), file.TqrxlZ(),
                                                             file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
 
                                                       if (hw.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
@@ -717,12 +717,12 @@ namespace Pelvera.SPListX.Exporting
 
                         // Version metadata is only written when the server version code is 1 or
                         // above.
-                        if (hw.Metadata.CreateMetadataFile && (int)item.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
+                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
                         {
                             
                             // Versions are skipped for LatestVersion and for list template code
                             // 112, whose history is not walked.
-                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 112)
+                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.GetList().__nc70b9b68fafe49b265fd7b7b() != 112)
                             {
                             
                                 using (__n9571a7e38acef1757c493517.pFFjOZ versions = item.SLiTX())
@@ -778,7 +778,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (permissionTask != null)
                                                     jh = permissionTask.Result;
 
-                                                jf += pl(version.__ne4c57ab5376b93f4b1464415().xmaZdZ(), version.__n90d944290d5a871ef9c998ce(),
+                                                jf += pl(version.__ne4c57ab5376b93f4b1464415().GetList(), version.__n90d944290d5a871ef9c998ce(),
                                                         version.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(),
                                                         "", jobId, false, null);
                                             }
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // When no version history is walked, only SP2013 sources write a
                                 // row here.
-                                if ( item.xmaZdZ().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
+                                if ( item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
                                 {
                                    rb();
                                  pq(E1WXf, ku, 1, 1, 0, 0);   
@@ -894,7 +894,7 @@ namespace Pelvera.SPListX.Exporting
                                         jh = permissionTask.Result;
 
 
-                                    jf += pl(item.xmaZdZ(), item.TqrxlZ(),
+                                    jf += pl(item.GetList(), item.TqrxlZ(),
                                             item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
 
                                     if (A8vZiZ != null)
@@ -1070,7 +1070,7 @@ namespace Pelvera.SPListX.Exporting
                         modifiedDate = item.__nd0fc033fe0615cbd05cb88c8();
 
                         // The OOkLy flag is cleared for list template code 108.
-                        if ((int)item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                        if ((int)item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                         {
                             OOkLy = 0;
 

@@ -151,7 +151,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // 108 marks a document set. Document sets never take this branch; they
                             // go to the else branch, which trims the path and may package them.
-                            if (this.umLokZ && location.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (this.umLokZ && location.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                             {
                                 if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (drDtpZ.__n44743630dc4ac83e8f128480() != 1))
                                 {
@@ -181,13 +181,13 @@ namespace Pelvera.SPListX.Exporting
                                 // The directory is set once from the path with its last segment
                                 // removed, so the document set lands at the parent level. ku is
                                 // then restored to the full path.
-                                if (location.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                                if (location.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                                 {
                                     //Trim for Document set folder
                                     string currentPath = ku;
                                     ku = currentPath.Substring(0, currentPath.LastIndexOf(bg.acq()));
                                     //Set Export Directory
-                                    CZZm0Z(location.xmaZdZ().__na125081a0ea7a5c88b26f709());
+                                    CZZm0Z(location.GetList().__na125081a0ea7a5c88b26f709());
                                     ku = currentPath;
                                 }
                                 // A non-empty hl means the filter could not be applied. The
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting
                                     bWxRE = -4;
                                     kx = bg.aoz();
                                     xmw2z = ou(bg.apa(), hl);
-                                    this.lj = string.Concat(bg.apb(), location.xmaZdZ().__na125081a0ea7a5c88b26f709(), bg.apc());
+                                    this.lj = string.Concat(bg.apb(), location.GetList().__na125081a0ea7a5c88b26f709(), bg.apc());
                                     lw = 0;
                                 }
 

@@ -26,7 +26,7 @@ namespace Pelvera.SPListX.Exporting
 				if (!string.IsNullOrEmpty(hc.FileOptions.VersionFileName))
 				{
 					configOutFname = hc.FileOptions.VersionFileName;
-					configOutFname = configOutFname.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
+					configOutFname = configOutFname.Replace(be.akb(), item.GetList().BYp5WZ());
 					// The date placeholder uses the current clock time, so two calls around a tick
 					// boundary can give different names for the same item.
 					configOutFname = configOutFname.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
@@ -94,7 +94,7 @@ namespace Pelvera.SPListX.Exporting
 				if (!string.IsNullOrEmpty(hc.FileOptions.AlternateFileName))
 				{
 					strValue = hc.FileOptions.AlternateFileName;
-					strValue = strValue.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
+					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahl(), item.__n0fc594b1c5bd7c30c6eac959().ToString(be.ahd()));
@@ -174,8 +174,8 @@ namespace Pelvera.SPListX.Exporting
 					item.Y1Nn6Z())
 				{
 					strValue = hc.FileOptions.AttachmentFolderName;
-					strValue = strValue.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
-					strValue = strValue.Replace(be.arm(), item.xmaZdZ().GetWeb().BYp5WZ());
+					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
+					strValue = strValue.Replace(be.arm(), item.GetList().GetWeb().BYp5WZ());
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.bbb(), item.__n75d6f53eed260574c386292f().ToString());
@@ -256,7 +256,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = hc.FileOptions.VersionFolderName;
 				}
 
-				strValue = strValue.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
+				strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 				strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 				strValue = strValue.Replace(be.aho(), versionIdentifier);
 			}

@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting {
                     // parentFolders ends up ordered from the nearest parent outwards, and the root
                     // is left out.
                     while (parentFolder != null) {
-                        if (string.Equals(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), parentFolder.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), parentFolder.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(currentFolder);
@@ -163,7 +163,7 @@ namespace Pelvera.SPListX.Exporting {
                     pendingParent = listItem.__nd8854e557838932bfe799d76();
                     pendingFolder = pendingParent;
                     while (pendingParent != null) {
-                        if (string.Equals(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), pendingParent.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), pendingParent.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(pendingFolder);
@@ -494,7 +494,7 @@ namespace Pelvera.SPListX.Exporting {
                                     jh = permissionTask.Result;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
-                                    pl(closure.IKGNs.xmaZdZ(), closure.IKGNs.TqrxlZ(), closure.IKGNs.__n90d944290d5a871ef9c998ce(), closure.IKGNs.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
+                                    pl(closure.IKGNs.GetList(), closure.IKGNs.TqrxlZ(), closure.IKGNs.__n90d944290d5a871ef9c998ce(), closure.IKGNs.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
                                 }
                                 po(closure.IKGNs.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
                             }

@@ -338,14 +338,14 @@ namespace Pelvera.SPListX.Exporting
                                         if (fz.Metadata.CreateMetadataFile)
                                         {
                                             if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
-                                                kh(folder.xmaZdZ(), folder.TqrxlZ(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
+                                                kh(folder.GetList(), folder.TqrxlZ(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
                                         }
                                         kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
                                     }
                                 }
                             }
 
-                            if (umLokZ && folder.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (umLokZ && folder.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                             {
                                 if (createSubFolder && fz.FileOptions.ExportPhysicalFile)
                                 {
@@ -561,7 +561,7 @@ namespace Pelvera.SPListX.Exporting
                                     ec = b.ar.we();
                                     xmw2z = jr(b.ar.wf(), ib);
                                     bWxRE = -4;
-                                    eo = b.ar.wg() + folder.xmaZdZ().__na125081a0ea7a5c88b26f709() + b.ar.wh();
+                                    eo = b.ar.wg() + folder.GetList().__na125081a0ea7a5c88b26f709() + b.ar.wh();
                                     fb = 0;
                                 }
                                 if (string.IsNullOrEmpty(ec))

@@ -1047,9 +1047,9 @@ namespace Pelvera.SPListX.Exporting
                     gv = item.__na9ab47c819acd40444456dc7();
                     hb = item.__n4c7869d08b6753c8fb8f4e0c();
                     jc = item.__naca6d4e37debfe7d592652fd();
-                    gy = item.xmaZdZ().BYp5WZ();
-                    qnBPAZ = item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
-                    AXP7rZ = item.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
+                    gy = item.GetList().BYp5WZ();
+                    qnBPAZ = item.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    AXP7rZ = item.GetList().__n44743630dc4ac83e8f128480().ToString();
                     hOgfZZ = item.__n35486bd99d56c30be7b46863();
                     oAwdGZ = item.__nd8854e557838932bfe799d76().RelativeUrl;
                     BP2AZ = item.wnHs5Z();

@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             if (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                             {
-                                                le(listItem.xmaZdZ(), listItem.TqrxlZ(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
+                                                le(listItem.GetList(), listItem.TqrxlZ(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
                                             }
                                         }
 
@@ -217,10 +217,10 @@ namespace Pelvera.SPListX.Exporting
                                 }
                             }
 
-                            // Items whose xmaZdZ type value is 108 never create a folder here.
+                            // Items whose GetList type value is 108 never create a folder here.
                             // They go to the else branch, which calls CZZm0Z with dq temporarily
                             // cut back by one path segment.
-                            if (umLokZ == true && listItem.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (umLokZ == true && listItem.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                             {
                                 if (createItemFolder && hc.FileOptions.ExportPhysicalFile)
                                 {
@@ -514,7 +514,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                if (listItem.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                                if (listItem.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                                 {
                                     string listRootFolder = dq;
                                     // dq is expected to contain the be.ζ() separator. LastIndexOf
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
                                     // content checks below still run. dq is restored after CZZm0Z
                                     // so later code sees the full path.
                                     dq = listRootFolder.Substring(0, listRootFolder.LastIndexOf(be.ζ()));
-                                    CZZm0Z(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709());
+                                    CZZm0Z(listItem.GetList().__na125081a0ea7a5c88b26f709());
                                     dq = listRootFolder;
                                 }
 
@@ -535,7 +535,7 @@ namespace Pelvera.SPListX.Exporting
                                     // -4 marks an item skipped because of gd. es is cleared along
                                     // with it.
                                     bWxRE = -4;
-                                    ef = be.aug() + listItem.xmaZdZ().__na125081a0ea7a5c88b26f709() + be.auh();
+                                    ef = be.aug() + listItem.GetList().__na125081a0ea7a5c88b26f709() + be.auh();
                                     es = 0;
                                 }
 

@@ -893,19 +893,19 @@ namespace Pelvera.SPListX.Exporting
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
                                                 __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                                                drDtpZ = folder.xmaZdZ();
+                                                drDtpZ = folder.GetList();
                                                 ppyWz = drDtpZ.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
                                                 __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a file = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                                                drDtpZ = file.xmaZdZ();
+                                                drDtpZ = file.GetList();
                                                 ppyWz = drDtpZ.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
                                                 __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                                                drDtpZ = documentSetVersion.xmaZdZ();
+                                                drDtpZ = documentSetVersion.GetList();
                                                 ppyWz = drDtpZ.GetWeb();
                                             }
 
@@ -1062,7 +1062,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remotelist;
 
-                        eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.xmaZdZ().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), documentSetVersion.__na9ab47c819acd40444456dc7());
@@ -1076,7 +1076,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remotelist;
 
-                        eventTitle = eventTitle.Replace(b.ar.adv(), folder.xmaZdZ().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.adv(), folder.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), folder.__na9ab47c819acd40444456dc7());
