@@ -481,14 +481,14 @@ Partial Public Class ActivityLogViewerForm
                 processedLogCount += 1
                 statusUpdater.OnProcessStatusUpdate(Resources2.agv(), CInt((processedLogCount / totalLogCount) * 100))
                 If LogGrid.InvokeRequired Then
-                    GridUpdateHelper.BPB1nZ(LogGrid, gridRow)
+                    GridUpdateHelper.AppendRow(LogGrid, gridRow)
                 Else
                     LogGrid.Rows.Add(gridRow)
                 End If
             Next
             ' The placeholder is added only when the load was not cancelled and produced no rows.
             If isCancelRequested = False And LogGrid.Rows.Count = 0 Then
-                GridUpdateHelper.BPB1nZ(LogGrid, Resources2.alp())
+                GridUpdateHelper.AppendRow(LogGrid, Resources2.alp())
             End If
         Catch ex As Exception
             Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.alq(), Resources2.ahf(), ex.Message)

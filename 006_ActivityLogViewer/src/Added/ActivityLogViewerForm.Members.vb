@@ -83,11 +83,11 @@ Namespace Core
             SetForegroundWindow(handle)
         End Sub
 
-        Public Shared Sub BPB1nZ(ByVal grid As DataGridView, ByVal row As DataGridViewRow)
+        Public Shared Sub AppendRow(ByVal grid As DataGridView, ByVal row As DataGridViewRow)
             DocumentTools.DataGridHelper.AppendRow(grid, row)
         End Sub
 
-        Public Shared Sub BPB1nZ(ByVal grid As DataGridView, ByVal text As String)
+        Public Shared Sub AppendRow(ByVal grid As DataGridView, ByVal text As String)
             DocumentTools.DataGridHelper.AppendRow(grid, New Object() {text})
         End Sub
 

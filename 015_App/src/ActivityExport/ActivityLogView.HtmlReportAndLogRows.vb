@@ -320,7 +320,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             If isLinkRow Then
                 Me.solution.ahr(Me.grid, values, isLinkRow, linkColumnIndex, isFilePathExceedsMaxLimit)
             Else
-                Me.solution.BPB1nZ(Me.grid, values, isHeader, isError, DataGridViewContentAlignment.TopLeft, DataGridViewContentAlignment.TopLeft)
+                Me.solution.AppendRow(Me.grid, values, isHeader, isError, DataGridViewContentAlignment.TopLeft, DataGridViewContentAlignment.TopLeft)
             End If
         End Sub
 

@@ -86,7 +86,7 @@ Namespace ExportTaskViews
     Friend Interface ay
         Sub __n18006a0de48f6706eee95a87()
         Sub __n4f173e83f6172e836223fe00()
-        Sub BPB1nZ(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
+        Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
         Sub __nac672c9be6d279a621678234()
         Sub __n901ca62d59c7baf772328630()
         ReadOnly Property ebb As String

@@ -264,7 +264,7 @@ Public Class RecordSearchForm
                     newRow.Tag = list.EncodedPropertyFieldKey
 
                     If BDCRecordsDatagridView.InvokeRequired Then
-                        __ne731725b715cfff53ae3cbb0.ControlInvoker.BPB1nZ(BDCRecordsDatagridView, newRow)
+                        __ne731725b715cfff53ae3cbb0.ControlInvoker.AppendRow(BDCRecordsDatagridView, newRow)
                     Else
                         BDCRecordsDatagridView.Rows.Add(newRow)
                     End If

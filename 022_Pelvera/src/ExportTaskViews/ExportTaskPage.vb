@@ -430,7 +430,7 @@ Partial Public Class ExportTaskPage
                 LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
                 ' A read error is shown as a bold row, and the method goes on with whatever was
                 ' loaded. If the result file was read before the error, hasResult is already True.
-                writer.BPB1nZ(New Object() {ex.Message}, True)
+                writer.AppendRow(New Object() {ex.Message}, True)
             End Try
 
             If hasResult Then
@@ -543,22 +543,22 @@ Partial Public Class ExportTaskPage
                     remainingLibraries = libraryTotal - processedLibraries
                     If remainingLibraries <= 0 Then remainingLibraries = processedLibraries
 
-                    writer.BPB1nZ(New Object() {MessageText.cpo()}, True)
+                    writer.AppendRow(New Object() {MessageText.cpo()}, True)
                     ' The summary block is written only for the blj() task type, the same type
                     ' that gets the details page.
                     If TaskType = MessageText.blj() Then
-                        writer.BPB1nZ(New Object() {MessageText.cpp(), processedLibraries}, False)
-                        writer.BPB1nZ(New Object() {MessageText.cpq(), foldersCreated}, False)
-                        writer.BPB1nZ(New Object() {MessageText.cpr(), foldersDeleted}, False)
-                        writer.BPB1nZ(New Object() {MessageText.cps(), filesExported}, False)
-                        writer.BPB1nZ(New Object() {MessageText.cpt(), filesDeleted}, False)
-                        writer.BPB1nZ(New Object() {MessageText.cpu(), filesIgnored}, False)
-                        writer.BPB1nZ(New Object() {MessageText.cpv(), totalErrors}, False)
-                        writer.BPB1nZ(New Object() {String.Empty, String.Empty}, False)
+                        writer.AppendRow(New Object() {MessageText.cpp(), processedLibraries}, False)
+                        writer.AppendRow(New Object() {MessageText.cpq(), foldersCreated}, False)
+                        writer.AppendRow(New Object() {MessageText.cpr(), foldersDeleted}, False)
+                        writer.AppendRow(New Object() {MessageText.cps(), filesExported}, False)
+                        writer.AppendRow(New Object() {MessageText.cpt(), filesDeleted}, False)
+                        writer.AppendRow(New Object() {MessageText.cpu(), filesIgnored}, False)
+                        writer.AppendRow(New Object() {MessageText.cpv(), totalErrors}, False)
+                        writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
                         ' The cpw() header is written only when the settings list at least one
                         ' library.
                         If libraryCount > 0 Then
-                            writer.BPB1nZ(New Object() {MessageText.cpw()}, True)
+                            writer.AppendRow(New Object() {MessageText.cpw()}, True)
                         End If
                     End If
 
@@ -608,19 +608,19 @@ Partial Public Class ExportTaskPage
                             If libraryRows.Length > 0 Then
                                 Dim firstRow As DataRow = libraryRows(0)
                                 shownRows += 1
-                                writer.BPB1nZ(New Object() {MessageText.cpy(), library(MessageText.clv())}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cpz(), folders}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqa(), files}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqb()}, True)
-                                writer.BPB1nZ(New Object() {MessageText.cqc(), exportedFiles + createdFiles}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqd(), deletedFiles}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqe()}, True)
-                                writer.BPB1nZ(New Object() {MessageText.cqf(), createdFolders}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqg(), deletedFolders}, False)
-                                writer.BPB1nZ(New Object() {String.Empty, String.Empty}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqh(), errors}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cpu(), ignoredFiles}, False)
-                                writer.BPB1nZ(New Object() {String.Empty, String.Empty}, False)
+                                writer.AppendRow(New Object() {MessageText.cpy(), library(MessageText.clv())}, False)
+                                writer.AppendRow(New Object() {MessageText.cpz(), folders}, False)
+                                writer.AppendRow(New Object() {MessageText.cqa(), files}, False)
+                                writer.AppendRow(New Object() {MessageText.cqb()}, True)
+                                writer.AppendRow(New Object() {MessageText.cqc(), exportedFiles + createdFiles}, False)
+                                writer.AppendRow(New Object() {MessageText.cqd(), deletedFiles}, False)
+                                writer.AppendRow(New Object() {MessageText.cqe()}, True)
+                                writer.AppendRow(New Object() {MessageText.cqf(), createdFolders}, False)
+                                writer.AppendRow(New Object() {MessageText.cqg(), deletedFolders}, False)
+                                writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
+                                writer.AppendRow(New Object() {MessageText.cqh(), errors}, False)
+                                writer.AppendRow(New Object() {MessageText.cpu(), ignoredFiles}, False)
+                                writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
                             End If
                             libraryIndex += 1
                             ' Progress is the share of libraries done, so the 3rd of 4 reports 75.
@@ -631,17 +631,17 @@ Partial Public Class ExportTaskPage
                             If libraryRows.Length > 0 Then
                                 Dim firstRow As DataRow = libraryRows(0)
                                 shownRows += 1
-                                writer.BPB1nZ(New Object() {MessageText.cpy(), library(MessageText.clv())}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cpz(), folders}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqa(), files}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqf(), createdFolders}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqg(), deletedFolders}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqc(), exportedFiles + createdFiles}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqd(), deletedFiles}, False)
-                                writer.BPB1nZ(New Object() {String.Empty, String.Empty}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqi(), ignoredFiles}, False)
-                                writer.BPB1nZ(New Object() {MessageText.cqj(), errors}, False)
-                                writer.BPB1nZ(New Object() {String.Empty, String.Empty}, False)
+                                writer.AppendRow(New Object() {MessageText.cpy(), library(MessageText.clv())}, False)
+                                writer.AppendRow(New Object() {MessageText.cpz(), folders}, False)
+                                writer.AppendRow(New Object() {MessageText.cqa(), files}, False)
+                                writer.AppendRow(New Object() {MessageText.cqf(), createdFolders}, False)
+                                writer.AppendRow(New Object() {MessageText.cqg(), deletedFolders}, False)
+                                writer.AppendRow(New Object() {MessageText.cqc(), exportedFiles + createdFiles}, False)
+                                writer.AppendRow(New Object() {MessageText.cqd(), deletedFiles}, False)
+                                writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
+                                writer.AppendRow(New Object() {MessageText.cqi(), ignoredFiles}, False)
+                                writer.AppendRow(New Object() {MessageText.cqj(), errors}, False)
+                                writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
                             End If
                             libraryIndex += 1
                             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
@@ -650,7 +650,7 @@ Partial Public Class ExportTaskPage
                 End If
 
             Else
-                writer.BPB1nZ(New Object() {MessageText.cmy()}, False)
+                writer.AppendRow(New Object() {MessageText.cmy()}, False)
             End If
 
             ' CommitBatch hands over the collected rows; for the table writers this is the adapter
@@ -692,7 +692,7 @@ Partial Public Class ExportTaskPage
                 End If
             Catch ex As Exception
                 LogHost.eWkNW().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
-                writer.BPB1nZ(New Object() {ex.Message}, True)
+                writer.AppendRow(New Object() {ex.Message}, True)
             End Try
 
             If hasResult Then
@@ -714,35 +714,35 @@ Partial Public Class ExportTaskPage
                         ' YesNoText returns for True. A null field leaves it empty and hides them.
                         Dim showMetadata As Boolean = CBool(IIf(metadataExists = MessageText.bkj(), True, False))
 
-                        writer.BPB1nZ(New Object() {MessageText.cop()}, True)
-                        writer.BPB1nZ(New Object() {String.Empty, MessageText.coq(), MessageText.cjz()}, True)
+                        writer.AppendRow(New Object() {MessageText.cop()}, True)
+                        writer.AppendRow(New Object() {String.Empty, MessageText.coq(), MessageText.cjz()}, True)
 
                         Dim sourceUser As String = MessageText.cor()
 
                         Dim defaultUser As String = MessageText.cor()
                         If Not (detailsRow.IsSourceDomainUserNameNull) Then sourceUser = detailsRow.SourceDomainUserName
 
-                        writer.BPB1nZ(New Object() {String.Empty, MessageText.eko(), sourceUser}, False)
+                        writer.AppendRow(New Object() {String.Empty, MessageText.eko(), sourceUser}, False)
 
                         If TaskType = MessageText.blj() Then
                             Dim batchExists As String = String.Empty
                             If Not (detailsRow.IsDoesBatchFileExistNull) Then batchExists = detailsRow.DoesBatchFileExist
                         End If
 
-                        writer.BPB1nZ(New Object() {String.Empty, MessageText.cos(), metadataExists}, False)
+                        writer.AppendRow(New Object() {String.Empty, MessageText.cos(), metadataExists}, False)
 
                         If showMetadata Then
-                            writer.BPB1nZ(New Object() {String.Empty, MessageText.cot(), IIf(hasExtractionError, MessageText.cou(), MessageText.cov())}, False)
+                            writer.AppendRow(New Object() {String.Empty, MessageText.cot(), IIf(hasExtractionError, MessageText.cou(), MessageText.cov())}, False)
                             If hasExtractionError Then
                                 ' True as the third argument marks a link. In the grid the third
                                 ' cell becomes underlined, and Enter or a left double-click opens
                                 ' the file at ActivityLogPath & cox() if it exists.
-                                writer.BPB1nZ(New Object() {String.Empty, MessageText.cow(), ActivityLogPath & MessageText.cox()}, True, True)
+                                writer.AppendRow(New Object() {String.Empty, MessageText.cow(), ActivityLogPath & MessageText.cox()}, True, True)
                             Else
-                                writer.BPB1nZ(New Object() {String.Empty, MessageText.cow(), MessageText.coy()}, False)
+                                writer.AppendRow(New Object() {String.Empty, MessageText.cow(), MessageText.coy()}, False)
                             End If
                         End If
-                        writer.BPB1nZ(New Object() {String.Empty}, False)
+                        writer.AppendRow(New Object() {String.Empty}, False)
                     End If
                 End If
 
@@ -758,7 +758,7 @@ Partial Public Class ExportTaskPage
                     Dim pairNumber As Int32 = 1
                     ' The pairs header is written only when at least one pair exists.
                     If pairCount > 0 Then
-                        writer.BPB1nZ(New Object() {MessageText.coz(), String.Empty, String.Empty}, True)
+                        writer.AppendRow(New Object() {MessageText.coz(), String.Empty, String.Empty}, True)
                     End If
 
                     For Each pair As LibrarySettings.ExportLibraryPairRow In pairs.Rows
@@ -770,7 +770,7 @@ Partial Public Class ExportTaskPage
                         If Not (library Is Nothing) Then
                             ' ExportIndex counts from 0, so index 0 is shown as 1.
                             pairNumber = exportIndex + 1
-                            writer.BPB1nZ(New Object() {pairNumber & MessageText.cpa(), destinationName, pair.Remarks}, True)
+                            writer.AppendRow(New Object() {pairNumber & MessageText.cpa(), destinationName, pair.Remarks}, True)
                             ' External types and associated fields belong to a pair by export
                             ' index; content types belong to the library by name.
                             Dim externalRows As DataRow() = externalTypes.Select(MessageText.cpb() & ValueFormatter.__n96f397fa6b31703baea07a75(exportIndex), MessageText.clv())
@@ -780,8 +780,8 @@ Partial Public Class ExportTaskPage
                             If externalRows.Length > 0 Then
                                 Dim separator As String = MessageText.bef()
                                 Dim contentTypeNames As New List(Of String)
-                                writer.BPB1nZ(New Object() {MessageText.cpc(), MessageText.cpd()}, True)
-                                writer.BPB1nZ(New Object() {String.Empty, MessageText.clv(), MessageText.cpe()}, True)
+                                writer.AppendRow(New Object() {MessageText.cpc(), MessageText.cpd()}, True)
+                                writer.AppendRow(New Object() {String.Empty, MessageText.clv(), MessageText.cpe()}, True)
                                 For Each contentType As LibrarySettings.ContentTypeRow In contentTypeRows
 
                                     ' Names are compared lower-cased with the invariant culture,
@@ -801,7 +801,7 @@ Partial Public Class ExportTaskPage
                                             Case SourceType.ExternalContentType
                                                 typeText = MessageText.cpg()
                                         End Select
-                                        writer.BPB1nZ(New Object() {String.Empty, externalType.Name, existsText, typeText}, False)
+                                        writer.AppendRow(New Object() {String.Empty, externalType.Name, existsText, typeText}, False)
                                     Catch ex As Exception
                                         LogHost.eWkNW().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
                                     End Try
@@ -813,8 +813,8 @@ Partial Public Class ExportTaskPage
                             Dim fieldRows As DataRow() = associatedFields.Select(MessageText.cpb() & ValueFormatter.__n96f397fa6b31703baea07a75(exportIndex), MessageText.cph())
                             Dim hasFields As Boolean = False
                             If fieldRows.Length > 0 Then
-                                writer.BPB1nZ(New Object() {MessageText.cpi(), MessageText.cpj()}, True)
-                                writer.BPB1nZ(New Object() {String.Empty, MessageText.cpk(), MessageText.cpe()}, True)
+                                writer.AppendRow(New Object() {MessageText.cpi(), MessageText.cpj()}, True)
+                                writer.AppendRow(New Object() {String.Empty, MessageText.cpk(), MessageText.cpe()}, True)
                                 hasFields = True
 
                                 Dim isRequired As Boolean = False
@@ -830,9 +830,9 @@ Partial Public Class ExportTaskPage
                                         ' are shown.
                                         If field.Type <> String.Empty Then
                                             fieldName = fieldName & MessageText.cmv() & field.Type & MessageText.bec()
-                                            writer.BPB1nZ(New Object() {String.Empty, fieldName, field.Exists}, False)
+                                            writer.AppendRow(New Object() {String.Empty, fieldName, field.Exists}, False)
                                         Else
-                                            writer.BPB1nZ(New Object() {String.Empty, field.SourceColumnName & MessageText.cmv() & field.SourceColumnType & MessageText.cmx(), field.Exists}, False)
+                                            writer.AppendRow(New Object() {String.Empty, field.SourceColumnName & MessageText.cmv() & field.SourceColumnType & MessageText.cmx(), field.Exists}, False)
                                         End If
                                     Catch ex As Exception
                                         LogHost.eWkNW().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
@@ -847,7 +847,7 @@ Partial Public Class ExportTaskPage
                 End If
 
             Else
-                writer.BPB1nZ(New Object() {MessageText.cmy()}, True)
+                writer.AppendRow(New Object() {MessageText.cmy()}, True)
             End If
 
             writer.__nac672c9be6d279a621678234()
@@ -998,7 +998,7 @@ Partial Public Class ExportTaskPage
                                 Dim firstValue As Double = 0.0
                                 Dim secondValue As Double = 0.0
                                 Dim thirdValue As Double = 0.0
-                                writer.BPB1nZ(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
+                                writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                                 processed += 1
                                 ' The "/" operator divides as Double, so 2 of 3 rows gives 66.67,
                                 ' which CInt turns into 67.
@@ -1035,7 +1035,7 @@ Partial Public Class ExportTaskPage
                         ' value fills both the cln() and clo() columns, and the filter decides
                         ' which of the two is visible. The paged branch above writes six values in
                         ' sheet column order instead.
-                        writer.BPB1nZ(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, (severity = -5))
+                        writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, (severity = -5))
                         processed += 1
                         __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
                         If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
@@ -1043,7 +1043,7 @@ Partial Public Class ExportTaskPage
                 End If
 
             Else
-                writer.BPB1nZ(New Object() {String.Empty, MessageText.com()}, False)
+                writer.AppendRow(New Object() {String.Empty, MessageText.com()}, False)
             End If
 
             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
@@ -1158,7 +1158,7 @@ Partial Public Class ExportTaskPage
                             While processed < batchSize AndAlso reader.Read()
                                 Dim firstValue As Double = 0.0
                                 Dim secondValue As Double = 0.0
-                                writer.BPB1nZ(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
+                                writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                                 processed += 1
                                 __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
                                 If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
@@ -1176,7 +1176,7 @@ Partial Public Class ExportTaskPage
                     While processed < batchSize AndAlso reader.Read()
                         Dim firstValue As Double = 0.0
                         Dim secondValue As Double = 0.0
-                        writer.BPB1nZ(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
+                        writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                         processed += 1
                         __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
                         If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
@@ -1184,7 +1184,7 @@ Partial Public Class ExportTaskPage
                 End If
 
             Else
-                writer.BPB1nZ(New Object() {MessageText.cnu()}, False)
+                writer.AppendRow(New Object() {MessageText.cnu()}, False)
             End If
 
             ' Completion is reported under clk(), the caption the metadata GridRowWriter is
@@ -1278,7 +1278,7 @@ Partial Public Class ExportTaskPage
                             ' Six values in the order of the source grid columns set in
                             ' Initialize. ChunkedTableWriter places them by position into the
                             ' sheet table.
-                            writer.BPB1nZ(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
+                            writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                             processed += 1
                             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
                             If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
@@ -1292,7 +1292,7 @@ Partial Public Class ExportTaskPage
                     End Try
                 End While
             Else
-                writer.BPB1nZ(New Object() {MessageText.cni()}, False)
+                writer.AppendRow(New Object() {MessageText.cni()}, False)
             End If
             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cnj(), 100)
 
@@ -1336,7 +1336,7 @@ Partial Public Class ExportTaskPage
                 End If
             Catch ex As Exception
                 LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.clt(), ex.Message)
-                writer.BPB1nZ(New Object() {ex.Message}, True)
+                writer.AppendRow(New Object() {ex.Message}, True)
             End Try
 
             If hasResult Then
@@ -1385,37 +1385,37 @@ Partial Public Class ExportTaskPage
 
                         libraryKind = CInt(library(MessageText.cly()))
 
-                        writer.BPB1nZ(New Object() {libraryNumber & MessageText.clz() & library(MessageText.clv()), String.Empty, libraryStatus}, True)
+                        writer.AppendRow(New Object() {libraryNumber & MessageText.clz() & library(MessageText.clv()), String.Empty, libraryStatus}, True)
                         libraryNumber += 1
 
-                        writer.BPB1nZ(New Object() {MessageText.cma(), MessageText.cmb(), MessageText.cjz()}, True)
+                        writer.AppendRow(New Object() {MessageText.cma(), MessageText.cmb(), MessageText.cjz()}, True)
                         ' CBool on a null flag column throws, which skips the rest of the listing
                         ' through the outer Catch.
-                        writer.BPB1nZ(New Object() {String.Empty, MessageText.cmc(), YesNoText(CBool(library(MessageText.cmd())))}, False)
+                        writer.AppendRow(New Object() {String.Empty, MessageText.cmc(), YesNoText(CBool(library(MessageText.cmd())))}, False)
 
                         ' Kind 1 shows three flags read from cmf(), cmh() and cmj(). Any other
                         ' kind shows two, read from cmh() and cmm().
                         If libraryKind = 1 Then
-                            writer.BPB1nZ(New Object() {String.Empty, MessageText.cme(), YesNoText(CBool(library(MessageText.cmf())))}, False)
-                            writer.BPB1nZ(New Object() {String.Empty, MessageText.cmg(), YesNoText(CBool(library(MessageText.cmh())))}, False)
-                            writer.BPB1nZ(New Object() {String.Empty, MessageText.cmi(), YesNoText(CBool(library(MessageText.cmj())))}, False)
+                            writer.AppendRow(New Object() {String.Empty, MessageText.cme(), YesNoText(CBool(library(MessageText.cmf())))}, False)
+                            writer.AppendRow(New Object() {String.Empty, MessageText.cmg(), YesNoText(CBool(library(MessageText.cmh())))}, False)
+                            writer.AppendRow(New Object() {String.Empty, MessageText.cmi(), YesNoText(CBool(library(MessageText.cmj())))}, False)
                         Else
-                            writer.BPB1nZ(New Object() {String.Empty, MessageText.cmk(), YesNoText(CBool(library(MessageText.cmh())))}, False)
-                            writer.BPB1nZ(New Object() {String.Empty, MessageText.cml(), YesNoText(CBool(library(MessageText.cmm())))}, False)
+                            writer.AppendRow(New Object() {String.Empty, MessageText.cmk(), YesNoText(CBool(library(MessageText.cmh())))}, False)
+                            writer.AppendRow(New Object() {String.Empty, MessageText.cml(), YesNoText(CBool(library(MessageText.cmm())))}, False)
 
                         End If
-                        writer.BPB1nZ(New Object() {String.Empty, MessageText.cmn(), YesNoText(CBool(library(MessageText.cmo())))}, False)
+                        writer.AppendRow(New Object() {String.Empty, MessageText.cmn(), YesNoText(CBool(library(MessageText.cmo())))}, False)
 
                         Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.__n96f397fa6b31703baea07a75(library(MessageText.clv())))
 
                         If contentTypeRows.Length > 0 Then
-                            writer.BPB1nZ(New Object() {MessageText.cmq(), MessageText.bfz()}, True)
+                            writer.AppendRow(New Object() {MessageText.cmq(), MessageText.bfz()}, True)
                             ' Only the first content type listed gets the bef() suffix.
                             Dim suffix As String = MessageText.bef()
 
                             For Each contentType As DataRow In contentTypeRows
 
-                                writer.BPB1nZ(New Object() {String.Empty, contentType(MessageText.clv()) & suffix}, False)
+                                writer.AppendRow(New Object() {String.Empty, contentType(MessageText.clv()) & suffix}, False)
                                 suffix = String.Empty
 
                             Next
@@ -1425,7 +1425,7 @@ Partial Public Class ExportTaskPage
 
                         If columnRows.Length > 0 Then
 
-                            writer.BPB1nZ(New Object() {MessageText.cmr(), MessageText.cms()}, True)
+                            writer.AppendRow(New Object() {MessageText.cmr(), MessageText.cms()}, True)
                             Dim isRequired As Boolean = False
 
                             For Each column As DataRow In columnRows
@@ -1437,17 +1437,17 @@ Partial Public Class ExportTaskPage
                                     isRequired = False
                                 End If
 
-                                writer.BPB1nZ(New Object() {String.Empty, column(MessageText.clv()) & IIf(isRequired, MessageText.cmu(), MessageText.cmv()) & column(MessageText.cmw()) & MessageText.cmx()}, False)
+                                writer.AppendRow(New Object() {String.Empty, column(MessageText.clv()) & IIf(isRequired, MessageText.cmu(), MessageText.cmv()) & column(MessageText.cmw()) & MessageText.cmx()}, False)
                             Next
 
                         End If
 
-                        writer.BPB1nZ(New Object() {String.Empty}, False)
+                        writer.AppendRow(New Object() {String.Empty}, False)
                     Next
                 End If
 
             Else
-                writer.BPB1nZ(New Object() {MessageText.cmy()}, True)
+                writer.AppendRow(New Object() {MessageText.cmy()}, True)
             End If
 
             writer.__nac672c9be6d279a621678234()
@@ -1993,7 +1993,7 @@ Partial Public Class ExportTaskPage
             title = text
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.BPB1nZ
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
             If link Then
                 owner.AddLinkRow(grid, values, True, 2)
             Else
@@ -2067,7 +2067,7 @@ Partial Public Class ExportTaskPage
             connectionString = connectionText
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.BPB1nZ
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
@@ -2193,7 +2193,7 @@ Partial Public Class ExportTaskPage
             sheetName = name
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.BPB1nZ
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
@@ -2307,7 +2307,7 @@ Partial Public Class ExportTaskPage
             connectionString = connectionText
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.BPB1nZ
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
@@ -2481,7 +2481,7 @@ Partial Public Class ExportTaskPage
             baseName = name
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.BPB1nZ
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
