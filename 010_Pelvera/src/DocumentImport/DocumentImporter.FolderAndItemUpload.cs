@@ -175,7 +175,7 @@ namespace DocumentImport {
                         // The gl.aab path is used only when the target scheme starts with the bxf
                         // prefix and gl.dbn is set. Otherwise the folder is made through the item
                         // object.
-                        if (gr != null && gr.xRXJGZ.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase) && gl != null && gl.dbn)
+                        if (gr != null && gr.Id.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase) && gl != null && gl.dbn)
                         {
                             ey = Resources.ResourceStrings.bxg();
                             ez = Resources.ResourceStrings.bxh();
@@ -183,7 +183,7 @@ namespace DocumentImport {
                             isRemote = true;
                             // If creation fails, the files go into the parent target path instead
                             // of the new folder.
-                            result = gl.aab(targetPath, gr.xRXJGZ, itemName, true);
+                            result = gl.aab(targetPath, gr.Id, itemName, true);
                             if (result)
                             {
                                 isLocked = true;
@@ -200,7 +200,7 @@ namespace DocumentImport {
                         }
                         else
                         {
-                            if (gr != null && gr.xRXJGZ.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase) && gl != null && gl.dbo)
+                            if (gr != null && gr.Id.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase) && gl != null && gl.dbo)
                             {
                                 isRemote = true;
                             }
@@ -256,7 +256,7 @@ namespace DocumentImport {
                         // A folder that already exists is never reported as locked, so the status
                         // line below reads as existing and not as created.
                         isLocked = false;
-                        if (gr != null && gr.xRXJGZ.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase))
+                        if (gr != null && gr.Id.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase))
                         {
                             isRemote = true;
                         }
@@ -307,7 +307,7 @@ namespace DocumentImport {
                             {
                                 try
                                 {
-                                    if (gr!=null && gr.xRXJGZ.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase))
+                                    if (gr!=null && gr.Id.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         if (isRemote && gl!=null && gl.dbo)
                                         {
@@ -318,7 +318,7 @@ namespace DocumentImport {
                                         }
                                     }
                                     result = folderItem.LoadProperties();
-                                    if (gr!=null && gr.xRXJGZ.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase))
+                                    if (gr!=null && gr.Id.StartsWith(Resources.ResourceStrings.bxf(), global::System.StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         if (isLocked && isRemote && gl!=null && gl.dbo)
                                         {

@@ -181,17 +181,17 @@ namespace DocumentImport
                         if (!targetSource.__ncaf97de34d89f8a7e0b0c006()) {
                             // Template path: the content type starts with the bqf prefix, xw
                             // allows templates (dos), and the request asks for one.
-                            if (contentType != null && contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
+                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
                                 try {
                                     // On SP2010 with dor set, the content type is applied through
                                     // xw and the folder is then updated; success reflects only the
                                     // final D9k1V call.
                                     if (xw != null && xw.dor && QuotaController.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
-                                        success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.xRXJGZ,targetSource.RpBinZ(),true);
+                                        success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
                                         success = targetSource.D9k1V();
                                     }
                                     else {
-                                        success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.xRXJGZ);
+                                        success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.Id);
                                     }
                                 }
                                 catch (Exception assignEx) {
@@ -206,7 +206,7 @@ namespace DocumentImport
                                     // on lists that need it.
                                     if (targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        if (contentType != null && contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
+                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
                                             vy = targetSource;
                                         }
                                     }
@@ -218,18 +218,18 @@ namespace DocumentImport
                                     // template is requested and otherwise falls back to the bqg
                                     // default. Other bqg-prefixed types are kept as they are.
                                     // Anything else uses bqg.
-                                    if (contentType!=null&&contentType.xRXJGZ.StartsWith(Resources.Messages.bqg(),StringComparison.InvariantCultureIgnoreCase))
+                                    if (contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqg(),StringComparison.InvariantCultureIgnoreCase))
                                     {
-                                        if ((contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))) {
+                                        if ((contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))) {
                                             if (useTemplate) {
-                                                contentTypeId=contentType.xRXJGZ;
+                                                contentTypeId=contentType.Id;
                                             }
                                             else {
                                                 contentTypeId = Resources.Messages.bqg();
                                             }
                                         }
                                         else {
-                                            contentTypeId = contentType.xRXJGZ;
+                                            contentTypeId = contentType.Id;
                                         }
                                     } 
                                     else {
@@ -255,7 +255,7 @@ namespace DocumentImport
                                         }
                                         // A bqf-prefixed type is never used on this path; it is
                                         // always created with the bqg default instead.
-                                        if (contentType!=null&&!contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))
+                                        if (contentType!=null&&!contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))
                                         { 
                                             try
                                             {
@@ -326,14 +326,14 @@ namespace DocumentImport
                             // here is only logged.
                             success = true;
                             try {
-                                if (targetSource.__n1fd7df15d30aa2581820c364()!= null && targetSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
+                                if (targetSource.__n1fd7df15d30aa2581820c364()!= null && targetSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
                                     vy = targetSource;
                                 }
                                 // Approval runs only on a forced template create into a list that
                                 // needs approval. Approval status 0 approves the item; any other
                                 // status leaves it unapproved.
                                 if ((targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
-                                    && contentType!=null&&contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&xw!=null&&xw.dos
+                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&xw!=null&&xw.dos
                                     && useTemplate && forceCreate) {
                                     bool approveItem = true;
                                     if (targetSource.GetList().__n1c5b1d8e326d96069b1abf1a()) {
@@ -377,7 +377,7 @@ namespace DocumentImport
                     if (success) {
                         // Outcome text: template assigned gives status 1, template not assigned
                         // gives 20 and clears messages, created gives 1, otherwise 20.
-                        if (contentType != null && contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && useTemplate != false) {
+                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && useTemplate != false) {
                               if (assigned) {
                                   record.dmq = Resources.Messages.bql();
                                 record.IivpQ = 1;

@@ -414,10 +414,10 @@ namespace DocumentImport
                                         }
                                         // The segment becomes the new parent only when headers are
                                         // included, or when the segment has no such object, or
-                                        // when its xRXJGZ does not start with the bqf prefix.
+                                        // when its Id does not start with the bqf prefix.
                                         // Otherwise later segments and the folder are placed under
                                         // the previous target.
-                                        if (IncludeHeaders || (object)segmentSource.__n1fd7df15d30aa2581820c364() == null || (object)segmentSource.__n1fd7df15d30aa2581820c364() != null && !segmentSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (IncludeHeaders || (object)segmentSource.__n1fd7df15d30aa2581820c364() == null || (object)segmentSource.__n1fd7df15d30aa2581820c364() != null && !segmentSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             parentSource = segmentSource;
                                             targetUrl = segmentSource.RelativeUrl;
@@ -644,7 +644,7 @@ namespace DocumentImport
                                                 }
                                                 else
                                                 {
-                                                    if (!vx.xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                    if (!vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                     }
@@ -656,7 +656,7 @@ namespace DocumentImport
                                             }
                                             else
                                             {
-                                                if (!folderSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                if (!folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                 {
                                                     subTargetUrl = folderSource.RelativeUrl;
                                                 }
@@ -666,7 +666,7 @@ namespace DocumentImport
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
                                                     // so subfolders get dnu = false.
-                                                    if (folderSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
+                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                         inheritFlag = false;
@@ -724,7 +724,7 @@ namespace DocumentImport
                                 // This runs after all children are done, so the exclusion applies
                                 // to the finished folder. keepPermissions is the negation of the
                                 // second check, as in the file branch.
-                                if (vx != null && vx.xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (vx != null && vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {

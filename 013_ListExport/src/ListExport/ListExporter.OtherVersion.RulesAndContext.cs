@@ -310,7 +310,7 @@ namespace ListExport
 
                 if (folderProperty.__n1fd7df15d30aa2581820c364() != null)
                 {
-                    FolderPath = folderProperty.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                    FolderPath = folderProperty.__n1fd7df15d30aa2581820c364().Id;
                 }
                 // The target folder is named after the folder itself, under the path where the
                 // generated XML is written.

@@ -15,8 +15,6 @@ namespace Pelvera.XPlica.Exporting
     {
         extension(SPContentType contentType)
         {
-            /// <summary>The content type's id (.ContentTypeAndApproval tests its prefix and writes it to the item's content type id column).</summary>
-            public string xRXJGZ => contentType.ID;
             /// <summary>The content type's name (written to the item's content type column, listed for association).</summary>
             public string __ne4a280d20f0fb19bff4121a7 => contentType.Name;
         }

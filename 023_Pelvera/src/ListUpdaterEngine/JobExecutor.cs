@@ -546,7 +546,7 @@ namespace ListUpdaterEngine
                 {
                     // This runs in finally, so it overrides the false set in catch. A content type
                     // chosen before the exception can still give true.
-                    result = ((contentType != null) && contentType.xRXJGZ.StartsWith(u.ajr(), StringComparison.InvariantCultureIgnoreCase));
+                    result = ((contentType != null) && contentType.Id.StartsWith(u.ajr(), StringComparison.InvariantCultureIgnoreCase));
                 }
             }
             return result;

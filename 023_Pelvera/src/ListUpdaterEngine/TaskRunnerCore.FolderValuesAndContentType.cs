@@ -331,13 +331,13 @@ namespace ListUpdaterEngine
 							// A name match whose id does not have the expected prefix still sets
 							// gu, so field checks use it, but no values are written and a message
 							// is returned.
-							if (gu.xRXJGZ.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
+							if (gu.Id.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								gs.bbi.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
 								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.GetInternalName(), fieldValue);
 
-								gs.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+								gs.BtwH3Z.BAdatZ(contentType.Id, ref fieldValue, ref fieldText, false);
 
 								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.GetInternalName(), fieldValue);
 								break;

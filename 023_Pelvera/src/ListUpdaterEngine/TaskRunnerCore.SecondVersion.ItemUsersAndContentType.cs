@@ -600,13 +600,13 @@ namespace ListUpdaterEngine
                                 // folder prefix, and a file accepts only one that does not. A
                                 // wrong kind stops the search at the first name match and reports
                                 // an error instead of looking further.
-                                if (this.gs.xRXJGZ.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     // Folders write secondValue from each BAdatZ split, while
                                     // files write firstValue.
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), secondValue);
-                                    gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
+                                    gq.BtwH3Z.BAdatZ(contentType.Id, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), secondValue);
                                     break;
                                 }
@@ -625,11 +625,11 @@ namespace ListUpdaterEngine
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
                                 this.gs = contentType;
-                                if (!this.gs.xRXJGZ.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (!this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), firstValue);
-                                    gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
+                                    gq.BtwH3Z.BAdatZ(contentType.Id, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), firstValue);
                                     break;
                                 }

@@ -939,13 +939,13 @@ namespace ListUpdaterEngine {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
                             this.fw = contentType;
-                            // Only types whose xRXJGZ does not start with aij are applied. A
+                            // Only types whose Id does not start with aij are applied. A
                             // matching name with that prefix gives the aiq message instead.
-                            if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
+                            if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
                                 this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                 document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
-                                this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                this.fp.BtwH3Z.BAdatZ(contentType.Id, ref fieldName, ref fieldValue);
                                 document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
@@ -969,7 +969,7 @@ namespace ListUpdaterEngine {
         }
         
         /// <summary>
-        /// For folders, only content types whose xRXJGZ starts with aij are applied. For files,
+        /// For folders, only content types whose Id starts with aij are applied. For files,
         /// only those that do not start with it. A name match of the other kind gives ain or aio.
         /// </summary>
         private string SetContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
@@ -989,11 +989,11 @@ namespace ListUpdaterEngine {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
                                 this.fw = contentType;
-                                if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
-                                    this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                    this.fp.BtwH3Z.BAdatZ(contentType.Id, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
@@ -1009,11 +1009,11 @@ namespace ListUpdaterEngine {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
                                 this.fw = contentType;
-                                if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
+                                if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
-                                    this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                    this.fp.BtwH3Z.BAdatZ(contentType.Id, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
@@ -1037,7 +1037,7 @@ namespace ListUpdaterEngine {
         }
         
         /// <summary>
-        /// For list items, only content types whose xRXJGZ starts with aij are applied. Other
+        /// For list items, only content types whose Id starts with aij are applied. Other
         /// matches give aik, and an unknown name gives ail.
         /// </summary>
         private string SetContentType(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string contentTypeName)
@@ -1055,11 +1055,11 @@ namespace ListUpdaterEngine {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
                             this.fw = contentType;
-                            if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                            if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
                                 this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                 item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
-                                this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                this.fp.BtwH3Z.BAdatZ(contentType.Id, ref fieldName, ref fieldValue);
                                 item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }

@@ -402,7 +402,7 @@ Namespace SiteManagement
 
 
                         SetNodeTextByAttribute(propertyNodes, ResourceStrings.ªЂ(), targetList.RelativeFolderPath)
-                        SetNodeTextByAttribute(propertyNodes, ResourceStrings.ªЃ(), targetList.Views.jlc.xRXJGZ.ToString.ToUpper())
+                        SetNodeTextByAttribute(propertyNodes, ResourceStrings.ªЃ(), targetList.Views.jlc.Id.ToString.ToUpper())
                         SetNodeTextByAttribute(propertyNodes, ResourceStrings.ªЄ(), targetList.Context.WebId.ToString.ToUpper())
 
 

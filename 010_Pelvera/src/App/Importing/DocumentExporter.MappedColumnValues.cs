@@ -568,10 +568,10 @@ namespace App.Importing
 							// For files, candidates whose id starts with the bpf prefix are
 							// rejected; the item branch below requires the opposite, so the same
 							// name can be valid for one kind and refused for the other.
-							if (!candidate.xRXJGZ.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
+							if (!candidate.Id.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								contentType = candidate;
-								currentTargetField.BAdatZ(contentType.xRXJGZ, ref name, ref resolvedValue, false);
+								currentTargetField.BAdatZ(contentType.Id, ref name, ref resolvedValue, false);
 								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
@@ -593,7 +593,7 @@ namespace App.Importing
 					{
 						if (String.Compare(candidate.__ne4a280d20f0fb19bff4121a7, name.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 						{
-							if (candidate.xRXJGZ.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
+							if (candidate.Id.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								contentType = candidate;
 								// Items write two fields: the source field gets the matched
@@ -601,7 +601,7 @@ namespace App.Importing
 								// are reused as scratch refs between the two calls.
 								currentSourceField.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref name, ref resolvedValue, false);
 								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.GetInternalName(), resolvedValue);
-								currentTargetField.BAdatZ(contentType.xRXJGZ, ref name, ref resolvedValue, false);
+								currentTargetField.BAdatZ(contentType.Id, ref name, ref resolvedValue, false);
 								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else

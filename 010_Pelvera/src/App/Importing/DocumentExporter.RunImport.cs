@@ -583,10 +583,10 @@ namespace App.Importing
                                   }
                                   // The parent only moves down into the new folder when Iok3gZ is
                                   // set, or when the folder has no __n1fd7df15d30aa2581820c364
-                                  // value, or that value's xRXJGZ does not start with bpe.
+                                  // value, or that value's Id does not start with bpe.
                                   // Otherwise later segments and the folder itself stay under the
                                   // previous parent.
-                                  if (this.Iok3gZ || (functionMM.__n1fd7df15d30aa2581820c364() == null) || !functionMM.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+                                  if (this.Iok3gZ || (functionMM.__n1fd7df15d30aa2581820c364() == null) || !functionMM.__n1fd7df15d30aa2581820c364().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
                                   {
                                       e = functionMM;
                                       directoryRelativeUrl = functionMM.RelativeUrl;
@@ -715,7 +715,7 @@ namespace App.Importing
                                       {
                                           directoryUrl = functionMinFile.RelativeUrl;
                                       }
-                                      else if (!functionMinFile.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+                                      else if (!functionMinFile.__n1fd7df15d30aa2581820c364().Id.StartsWith(ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
                                       {
                                           directoryUrl = functionMinFile.RelativeUrl;
                                       }

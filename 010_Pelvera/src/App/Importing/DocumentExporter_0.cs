@@ -98,7 +98,7 @@ namespace App.Importing
 							// The first branch is taken only when the source type starts with the
 							// value from bpe(), eq is set and its flag is on, and the response
 							// carries a body. Only this branch can set isUnderLimitLevel.
-							if (fileSystemInfo != null && fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && eq != null && eq.cwg && isLimitExists != false)
+							if (fileSystemInfo != null && fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && eq != null && eq.cwg && isLimitExists != false)
 							{
 								try
 								{
@@ -107,11 +107,11 @@ namespace App.Importing
 									// method.
 									if (eq != null && eq.cwf && fa.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Hosted)
 									{
-										isImported = eq.aha(spTargetItem.__nd8854e557838932bfe799d76().RelativeUrl, fileSystemInfo.xRXJGZ, spTargetItem.RpBinZ(), true);
+										isImported = eq.aha(spTargetItem.__nd8854e557838932bfe799d76().RelativeUrl, fileSystemInfo.Id, spTargetItem.RpBinZ(), true);
 									}
 									else
 									{
-										isImported = spTargetItem.__n7bf6b133ee96f69c07841dbc(fileSystemInfo.xRXJGZ);
+										isImported = spTargetItem.__n7bf6b133ee96f69c07841dbc(fileSystemInfo.Id);
 									}
 								}
 								catch (Exception docSetError)
@@ -132,13 +132,13 @@ namespace App.Importing
 									// bpf() when the source type is missing or does not start with
 									// bpf(), and also when it starts with bpe() but the response
 									// has no body.
-									if (fileSystemInfo != null && fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
+									if (fileSystemInfo != null && fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
 									{
-										if (fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+										if (fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
 										{
 											if (isLimitExists)
 											{
-												startImportPath = fileSystemInfo.xRXJGZ;
+												startImportPath = fileSystemInfo.Id;
 											}
 											else
 											{
@@ -147,7 +147,7 @@ namespace App.Importing
 										}
 										else
 										{
-											startImportPath = fileSystemInfo.xRXJGZ;
+											startImportPath = fileSystemInfo.Id;
 										}
 									}
 									else
@@ -174,7 +174,7 @@ namespace App.Importing
 										{
 											spTargetItem.__nbcc0a91c7bd58cc4d081c7cc();
 										}
-										if (fileSystemInfo != null && !fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+										if (fileSystemInfo != null && !fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
 										{
 											try
 											{
@@ -259,7 +259,7 @@ namespace App.Importing
 					{
 						// This condition decides the log tag and priority. Priority 20 marks the
 						// plain-success cases, and priority 1 marks the processed or limit cases.
-						if (fileSystemInfo != null && fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && isLimitExists != false)
+						if (fileSystemInfo != null && fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && isLimitExists != false)
 						{
 							if (isUnderLimitLevel)
 							{

@@ -36,7 +36,7 @@ namespace App.Principals
         /// This overload builds the folder from a loader's context. Size is always 0 here because
         /// the loader does not supply it.
         /// </summary>
-        internal FolderItem(SiteMetadataLoader loader) : this(loader.Context.ftk, loader.Context.xRXJGZ, loader.RelativeUrl, loader.Context.ftf, 0L)
+        internal FolderItem(SiteMetadataLoader loader) : this(loader.Context.ftk, loader.Context.Id, loader.RelativeUrl, loader.Context.ftf, 0L)
         {
         }
 

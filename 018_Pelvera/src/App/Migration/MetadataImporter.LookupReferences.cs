@@ -193,7 +193,7 @@ namespace App.Migration
 
                         if (_mappedNode != null)
                         {
-                            node.Attributes[Strings.cma()].Value = _mappedNode.xRXJGZ.ToString();
+                            node.Attributes[Strings.cma()].Value = _mappedNode.Id.ToString();
                         }
                         else if (hisList != null)
                         {
@@ -604,7 +604,7 @@ namespace App.Migration
                             ContentTypeNode mappedNode = ItemLookup.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(srcNode.__ne4a280d20f0fb19bff4121a7);
                             if (mappedNode != null)
                             {
-                                attr.Value = mappedNode.xRXJGZ.ToString();
+                                attr.Value = mappedNode.Id.ToString();
                             }
                             else
                             {

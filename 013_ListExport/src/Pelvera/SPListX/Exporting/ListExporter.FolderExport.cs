@@ -130,7 +130,7 @@ namespace Pelvera.SPListX.Exporting {
                             folderCreated = false;
                             contentTypeName = string.Empty;
                             if (entry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                contentTypeName = entry.Value.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                                contentTypeName = entry.Value.__n1fd7df15d30aa2581820c364().Id;
                             }
                             // Folders whose content type name starts with the bg.apd() prefix get
                             // the extra document-set handling: an optional package folder and a
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting {
                             pendingCreated = false;
                             pendingContentType = string.Empty;
                             if (pendingEntry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                pendingContentType = pendingEntry.Value.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                                pendingContentType = pendingEntry.Value.__n1fd7df15d30aa2581820c364().Id;
                             }
                             if (pendingContentType.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase) && hw.Metadata.CreateMetadataFile) {
                                 ob(pendingEntry.Value, listId, pendingEntry.Key);
@@ -472,7 +472,7 @@ namespace Pelvera.SPListX.Exporting {
                         // For lists of type 0, every folder is exported as an item. For type 1,
                         // exportAsItem stays false in both outcomes of the inner check.
                         if (drDtpZ.__n44743630dc4ac83e8f128480() == 1) {
-                            if (contentType != null && !contentType.xRXJGZ.Equals(bg.apr(), System.StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511()) {
+                            if (contentType != null && !contentType.Id.Equals(bg.apr(), System.StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511()) {
                                 exportAsItem = false;
                             }
                         } else if (drDtpZ.__n44743630dc4ac83e8f128480() == 0) {

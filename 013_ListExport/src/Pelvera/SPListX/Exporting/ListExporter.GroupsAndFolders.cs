@@ -312,7 +312,7 @@ namespace Pelvera.SPListX.Exporting
                                 listSettings = drDtpZ.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(folder.__na9ab47c819acd40444456dc7());
                                 if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
                                 {
-                                    if (listSettings != null && !listSettings.xRXJGZ.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
+                                    if (listSettings != null && !listSettings.Id.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
                                         exportListDirectly = false;
                                 }
                                 else if (drDtpZ.__n44743630dc4ac83e8f128480() == 0)

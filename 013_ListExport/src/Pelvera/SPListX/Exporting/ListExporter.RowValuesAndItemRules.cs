@@ -775,7 +775,7 @@ namespace Pelvera.SPListX.Exporting
                 // none.
                 if (folder.__n1fd7df15d30aa2581820c364() != null)
                 {
-                    iy = folder.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                    iy = folder.__n1fd7df15d30aa2581820c364().Id;
                 }
                 var folderPath = System.IO.Path.Combine(targetFolder, gp);
                 // This block runs whatever the rule decided, so the packaging folder and metadata

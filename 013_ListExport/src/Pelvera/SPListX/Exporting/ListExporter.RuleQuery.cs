@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
                                 // instead of jZmJJZ.
                                 if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
                                 {
-                                    if (recurrenceData != null && !recurrenceData.xRXJGZ.Equals(be.atu(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
+                                    if (recurrenceData != null && !recurrenceData.Id.Equals(be.atu(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
                                     {
                                         status1 = false;
                                     }

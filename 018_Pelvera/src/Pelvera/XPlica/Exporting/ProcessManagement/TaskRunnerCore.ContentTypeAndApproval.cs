@@ -289,11 +289,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						// A file may not take a destination content type whose ID starts with this
 						// prefix. The folder overload requires the opposite.
-						if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+						if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
-							_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+							_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
 							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
@@ -366,11 +366,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									// The type is looked up again after the association, so the
 									// newly added type is the one applied.
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
-									if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
-										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
 										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
@@ -414,7 +414,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
-						_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+						_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
 						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 					}
 					if (_destinationContentType == null)
@@ -467,11 +467,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								{
 									_destinationList.__n0bbd361442aae25a93022d76();
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
-									if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
-										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
 										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
@@ -513,11 +513,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
-						if (_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+						if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
-							_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+							_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
 							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
@@ -575,11 +575,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								{
 									_destinationList.__n0bbd361442aae25a93022d76();
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
-									if (_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+									if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
-										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
 										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
