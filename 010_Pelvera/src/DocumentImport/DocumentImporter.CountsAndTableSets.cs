@@ -546,7 +546,7 @@ namespace DocumentImport
 			cl = new DataSet();
 			
 			AMjZSZ = true;
-			YU5yFZ = DateTime.Now;
+			createdDate = DateTime.Now;
 			da = DateTime.Now;
 			FdfXU = DateTime.Now;
 			qPBhn = DateTime.Now;

@@ -706,7 +706,7 @@ namespace a
         #region Export of List item data methods
 
         /// <summary>
-        /// Works out the list item created date into YU5yFZ and the modified date into ha. It reads
+        /// Works out the list item created date into createdDate and the modified date into ha. It reads
         /// property values from RRfUNZ; listItem is not read here. Created results go to gy and
         /// RHTEP, modified results to gz and ir, the same fields the folder method uses.
         /// </summary>
@@ -727,12 +727,12 @@ namespace a
                     switch (gf.MetadataSettings.FileCreatedDateOptions)
                     {
                         case Pelvera.XPlica.SystemDateUpdateOptions.TimeCreated:
-                            YU5yFZ = System.DateTime.MinValue;
+                            createdDate = System.DateTime.MinValue;
                             break;
                         case Pelvera.XPlica.SystemDateUpdateOptions.ColumnValue:
                             Pelvera.SharePoint.Remoting.SPField createdField = null;
 
-                            // When no field is found under bo.aus(), l1yHZ copies YU5yFZ as it
+                            // When no field is found under bo.aus(), l1yHZ copies createdDate as it
                             // stands on entry. Nothing is read from the server.
                             if (jt.E8jkU.TryGetValue(bo.aus(), out createdField))
                             {
@@ -748,19 +748,19 @@ namespace a
                                     catch (System.Exception ex)
                                     {
                                         message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
-                                        YU5yFZ = System.DateTime.MinValue;
+                                        createdDate = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
                                 }
                             }
                             else
                             {
-                                l1yHZ = YU5yFZ;
+                                l1yHZ = createdDate;
                             }
 
                             break;
                         case Pelvera.XPlica.SystemDateUpdateOptions.UserProvided:
-                            YU5yFZ = System.DateTime.MinValue;
+                            createdDate = System.DateTime.MinValue;
                             dateText = gf.MetadataSettings.FileCreatedDate;
                             System.String userDateFormat = jm.Lookup.DateFormat + bo.avd() + jm.Lookup.TimeFormat;
 
@@ -768,23 +768,23 @@ namespace a
                             {
                                 if (userDateFormat.Trim() == "")
                                 {
-                                    YU5yFZ = System.DateTime.Parse(dateText, System.Globalization.CultureInfo.CurrentCulture);
+                                    createdDate = System.DateTime.Parse(dateText, System.Globalization.CultureInfo.CurrentCulture);
                                 }
                                 else
                                 {
-                                    YU5yFZ = System.DateTime.ParseExact(dateText, userDateFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                    createdDate = System.DateTime.ParseExact(dateText, userDateFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                 }
                             }
                             catch (System.Exception ex)
                             {
                                 message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
-                                YU5yFZ = System.DateTime.MinValue;
+                                createdDate = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
 
                             break;
                         case Pelvera.XPlica.SystemDateUpdateOptions.ColumnMapping:
-                            YU5yFZ = System.DateTime.MinValue;
+                            createdDate = System.DateTime.MinValue;
 
                             if (io != null)
                             {
@@ -797,17 +797,17 @@ namespace a
                                     {
                                         if (columnDateFormat.Trim() == "")
                                         {
-                                            YU5yFZ = System.DateTime.Parse(dateText, System.Globalization.CultureInfo.CurrentCulture);
+                                            createdDate = System.DateTime.Parse(dateText, System.Globalization.CultureInfo.CurrentCulture);
                                         }
                                         else
                                         {
-                                            YU5yFZ = System.DateTime.ParseExact(dateText, columnDateFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                            createdDate = System.DateTime.ParseExact(dateText, columnDateFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                         }
                                     }
                                     catch (System.Exception ex)
                                     {
                                         message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
-                                        YU5yFZ = System.DateTime.MinValue;
+                                        createdDate = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
                                 }
@@ -833,10 +833,10 @@ namespace a
                         {
                             try
                             {
-                                YU5yFZ = System.DateTime.Parse(gf.MetadataSettings.AlternateFileCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                createdDate = System.DateTime.Parse(gf.MetadataSettings.AlternateFileCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
                                 alternateApplied = true;
                                 // On success the notice reports DateTime.Now rather than the
-                                // alternate text that was actually applied, while YU5yFZ holds the
+                                // alternate text that was actually applied, while createdDate holds the
                                 // parsed alternate value.
                                 message = bo.blm() + DateTime.Now.ToString() + bo.bnc();
                             }

@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
 							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
-								details.Created = YU5yFZ;
+								details.Created = createdDate;
 							}
 							else
 							{
@@ -726,7 +726,7 @@ namespace ListUpdaterEngine
 							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
-								details.Created = YU5yFZ;
+								details.Created = createdDate;
 							}
 							else
 							{

@@ -369,28 +369,28 @@ namespace ListUpdaterEngine
                     switch (options)
                     {
                         case Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions.CurrentClientDateTime:
-                            YU5yFZ = DateTime.Now;
+                            createdDate = DateTime.Now;
                             break;
                         case Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions.SpecificDate:
                             {
-                                YU5yFZ = DateTime.MinValue;
+                                createdDate = DateTime.MinValue;
                                 try
                                 {
                                     // A SpecificDate that cannot be parsed in the current culture
                                     // falls back to the current local time. The parse error is
                                     // kept so that the fallback and flag logic below still see it.
-                                    YU5yFZ = DateTime.Parse(gn.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                    createdDate = DateTime.Parse(gn.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                                 }
                                 catch (Exception ex)
                                 {
                                     createdError = b.y.afk() + ex.Message + b.y.afl() + gn.Metadata.FileCreatedDate + b.y.afm();
-                                    YU5yFZ = DateTime.Now;
+                                    createdDate = DateTime.Now;
                                 }
                                 break;
                             }
                         case Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions.ExternalField:
                             {
-                                YU5yFZ = DateTime.Now;
+                                createdDate = DateTime.Now;
                                 if (it != null)
                                 {
                                     if (ooBIY.Columns.Contains(gn.Metadata.FileCreatedDate))
@@ -414,17 +414,17 @@ namespace ListUpdaterEngine
                                         // exact, culture-invariant match of the whole text.
                                         if (dateFormat.Trim() == "")
                                         {
-                                            YU5yFZ = DateTime.Parse(createdText, CultureInfo.CurrentCulture);
+                                            createdDate = DateTime.Parse(createdText, CultureInfo.CurrentCulture);
                                         }
                                         else
                                         {
-                                            YU5yFZ = DateTime.ParseExact(createdText, dateFormat.Trim(), CultureInfo.InvariantCulture);
+                                            createdDate = DateTime.ParseExact(createdText, dateFormat.Trim(), CultureInfo.InvariantCulture);
                                         }
                                     }
                                     catch (Exception ex)
                                     {
                                         createdError = b.y.adk() + gn.Metadata.FileCreatedDate + b.y.afn() + ex.Message + b.y.aam() + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdText);
-                                        YU5yFZ = DateTime.Now;
+                                        createdDate = DateTime.Now;
                                     }
                                 }
                                 break;
@@ -449,7 +449,7 @@ namespace ListUpdaterEngine
                             }
                         default:
                             {
-                                // An option not handled above leaves YU5yFZ unchanged and only
+                                // An option not handled above leaves createdDate unchanged and only
                                 // reports the option name as an error.
                                 createdError = b.y.aeu() + gn.Metadata.FileCreatedDateOptions.ToString() + b.y.afo();
                                 break;
@@ -461,18 +461,18 @@ namespace ListUpdaterEngine
                     {
                         if (!string.Equals(hd.MetadataSettings.AlternateFileCreatedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             try
                             {
-                                YU5yFZ = DateTime.Parse(hd.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(hd.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
                                 createdError = string.Empty;
                             }
                             catch (Exception ex)
                             {
-                                // If the alternate date cannot be parsed, YU5yFZ stays MinValue
+                                // If the alternate date cannot be parsed, createdDate stays MinValue
                                 // and the error stands. hn stays false, so the error is wrapped by
                                 // lf and hk is set.
-                                YU5yFZ = DateTime.MinValue;
+                                createdDate = DateTime.MinValue;
                                 createdError = b.y.afk() + ex.Message + b.y.afl() + hd.MetadataSettings.AlternateFileCreatedDate + b.y.afp();
                             }
                             if (string.IsNullOrEmpty(createdError))
@@ -483,7 +483,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            // When the alternate setting equals adz, YU5yFZ is left as computed.
+                            // When the alternate setting equals adz, createdDate is left as computed.
                             // Only a note carrying today's short date is recorded, and hn marks it
                             // as informational.
                             hn = true;
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
                         // Equality with DateTime.MinValue is what picks the branch. When l1yHZ
-                        // still holds the value derived from baseDate, the computed YU5yFZ is
+                        // still holds the value derived from baseDate, the computed createdDate is
                         // written with Unspecified kind. When it holds the item's own value from
                         // the Original cases, that value is written as UTC.
                         if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
@@ -522,7 +522,7 @@ namespace ListUpdaterEngine
                             // Utc right after. Later writes through gr therefore keep assuming
                             // UTC.
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, YU5yFZ.ToString(b.y.afs()));
+                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDate.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }

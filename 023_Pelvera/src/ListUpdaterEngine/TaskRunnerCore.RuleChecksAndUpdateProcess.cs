@@ -198,7 +198,7 @@ namespace ListUpdaterEngine
             B7msN = string.Empty;
             rRgYy = string.Empty;
             umLokZ = true;
-            YU5yFZ = DateTime.Now;
+            createdDate = DateTime.Now;
             l1yHZ = DateTime.MinValue;
             hp = DateTime.Now;
             hq = DateTime.MinValue;

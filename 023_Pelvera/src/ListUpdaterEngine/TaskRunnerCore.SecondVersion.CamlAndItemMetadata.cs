@@ -429,7 +429,7 @@ namespace ListUpdaterEngine
 		{
 			this.y0wycZ = string.Empty;
 			this.dk = 0.0;
-			this.YU5yFZ = DateTime.Now;
+			this.createdDate = DateTime.Now;
 			this.dl = DateTime.Now;
 			this.BP2AZ = string.Empty;
 			this.PjDBl = string.Empty;
@@ -441,7 +441,7 @@ namespace ListUpdaterEngine
 				if (item.__ncaf97de34d89f8a7e0b0c006())
 				{
 					this.dk = 0.0;
-					this.YU5yFZ = item.__n0fc594b1c5bd7c30c6eac959();
+					this.createdDate = item.__n0fc594b1c5bd7c30c6eac959();
 					this.dl = item.__nd0fc033fe0615cbd05cb88c8();
 					this.ec = item.BYp5WZ();
 					// The text after the last '.' in ec is used as the extension. With
@@ -518,7 +518,7 @@ namespace ListUpdaterEngine
 					this.en = rows[0];
 					this.R18Bs(this.en);
 				}
-				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.qnBPAZ, this.AXP7rZ, false);
+				this.hq(this.createdDate, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.qnBPAZ, this.AXP7rZ, false);
 				this.pjszUZ(item);
 			}
 			else if (this.ZLQ3L == a.y.ώ() || this.ZLQ3L == a.y.Э())
@@ -528,7 +528,7 @@ namespace ListUpdaterEngine
 					this.de = true;
 					this.en = rows[0];
 				}
-				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.qnBPAZ, this.AXP7rZ, false);
+				this.hq(this.createdDate, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.qnBPAZ, this.AXP7rZ, false);
 				this.pjszUZ(item);
 			}
 			// Delete actions skip every metadata step; only the file properties gathered above

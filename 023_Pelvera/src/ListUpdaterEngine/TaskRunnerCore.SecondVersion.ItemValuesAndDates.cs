@@ -360,15 +360,15 @@ namespace ListUpdaterEngine
                     switch (createdOption)
                     {
                         case SystemDateUpdateOptions.Now:
-                            YU5yFZ = DateTime.Now;
+                            createdDate = DateTime.Now;
                             break;
                         case SystemDateUpdateOptions.SpecificDate:
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             try
                             {
                                 // The fixed date is parsed with the current UI culture. A string
                                 // saved under one culture may fail to parse under another.
-                                YU5yFZ = DateTime.Parse(gl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(gl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch (Exception ex)
                             {
@@ -381,13 +381,13 @@ namespace ListUpdaterEngine
                                 createdError = string.Concat(parts);
                                 // On a parse failure the time falls back to now and the error is
                                 // kept, so the alternate-date logic below can still replace it.
-                                YU5yFZ = DateTime.Now;
+                                createdDate = DateTime.Now;
                             }
                             break;
                         case SystemDateUpdateOptions.MappedColumn:
                             // Now is the default. If en is null, the mapped value is never read
                             // and no error is raised.
-                            YU5yFZ = DateTime.Now;
+                            createdDate = DateTime.Now;
                             if (en != null)
                             {
                                 if (ooBIY.Columns.Contains(gl.Metadata.FileCreatedDate))
@@ -410,11 +410,11 @@ namespace ListUpdaterEngine
                                 {
                                     if (createdFormat.Trim() == "")
                                     {
-                                        YU5yFZ = DateTime.Parse(createdText, CultureInfo.CurrentCulture);
+                                        createdDate = DateTime.Parse(createdText, CultureInfo.CurrentCulture);
                                     }
                                     else
                                     {
-                                        YU5yFZ = DateTime.ParseExact(createdText, createdFormat.Trim(), CultureInfo.InvariantCulture);
+                                        createdDate = DateTime.ParseExact(createdText, createdFormat.Trim(), CultureInfo.InvariantCulture);
                                     }
                                 }
                                 catch (Exception ex)
@@ -427,7 +427,7 @@ namespace ListUpdaterEngine
                                     parts[4] = a.y.zd();
                                     parts[5] = StringFormat.Quotes((object)createdText);
                                     createdError = string.Concat(parts);
-                                    YU5yFZ = DateTime.Now;
+                                    createdDate = DateTime.Now;
                                 }
                             }
                             break;
@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
                             createdSource = "";
                             try
                             {
-                                // Only l1yHZ is set from the source document. YU5yFZ keeps its
+                                // Only l1yHZ is set from the source document. createdDate keeps its
                                 // earlier value, and the non-MinValue branch below writes l1yHZ.
                                 l1yHZ = item.__n0fc594b1c5bd7c30c6eac959();
                             }
@@ -464,17 +464,17 @@ namespace ListUpdaterEngine
                         if (!string.Equals(cz.MetadataSettings.AlternateFileCreatedDate, a.y.aje(),
                             StringComparison.InvariantCultureIgnoreCase))
                         {
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             try
                             {
-                                YU5yFZ = DateTime.Parse(cz.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(cz.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
                                 // On success the error is cleared, and it is then replaced by a
                                 // notice naming the alternate date, with dj set.
                                 createdError = string.Empty;
                             }
                             catch (Exception ex)
                             {
-                                YU5yFZ = DateTime.MinValue;
+                                createdDate = DateTime.MinValue;
                                 string[] parts = new string[5];
                                 parts[0] = a.y.akj();
                                 parts[1] = ex.Message;
@@ -512,13 +512,13 @@ namespace ListUpdaterEngine
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         createdField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
-                        // A MinValue l1yHZ means no source date was read. YU5yFZ is written with
+                        // A MinValue l1yHZ means no source date was read. createdDate is written with
                         // the Unspecified kind so it is not shifted, and the kind is then set back
                         // to Utc.
                         if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, YU5yFZ.ToString(a.y.akq()));
+                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDate.ToString(a.y.akq()));
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else

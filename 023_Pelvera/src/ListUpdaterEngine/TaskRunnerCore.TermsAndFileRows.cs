@@ -677,7 +677,7 @@ namespace ListUpdaterEngine
 		{
 			y0wycZ = string.Empty;
 			ho = 0;
-			YU5yFZ = DateTime.Now;
+			createdDate = DateTime.Now;
 			hp = DateTime.Now;
 			BP2AZ = string.Empty;
 			PjDBl = string.Empty;
@@ -688,7 +688,7 @@ namespace ListUpdaterEngine
 				if (spFile.__ncaf97de34d89f8a7e0b0c006())
 				{
 					ho = 0;
-					YU5yFZ = spFile.__n0fc594b1c5bd7c30c6eac959();
+					createdDate = spFile.__n0fc594b1c5bd7c30c6eac959();
 					hp = spFile.__nd0fc033fe0615cbd05cb88c8();
 					ig = spFile.BYp5WZ();
 					// This is the text after the last dot: "report.final.docx" gives "docx". A
@@ -766,7 +766,7 @@ namespace ListUpdaterEngine
 					// Only this mode passes the row to R18Bs before kp runs.
 					R18Bs(it);
 				}
-				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+				kp(createdDate, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
 				pjszUZ(spFile);
 			}
 
@@ -777,7 +777,7 @@ namespace ListUpdaterEngine
 					hi = true;
 					it = rows[0];
 				}
-				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+				kp(createdDate, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
 				pjszUZ(spFile);
 			}
 

@@ -48,7 +48,7 @@ namespace ListUpdaterEngine
                 }
                 // Both branches pass the same arguments with a final false. Keep the two calls
                 // identical so that each mode sees the same state.
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
                 lg(file);
             }
             else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
@@ -58,7 +58,7 @@ namespace ListUpdaterEngine
                     eb = true;
                     fe = rows[0];
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
                 lg(file);
             }
 
@@ -287,7 +287,7 @@ namespace ListUpdaterEngine
                     fe = rows[0];
                     R18Bs(fe);
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
                 pjszUZ(item);
             }
             else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
@@ -297,7 +297,7 @@ namespace ListUpdaterEngine
                     eb = true;
                     fe = rows[0];
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
                 pjszUZ(item);
             }
 

@@ -407,7 +407,7 @@ namespace ListUpdaterEngine
         }
         
         /// <summary>
-        /// Works out the file created date (YU5yFZ) and modified date (ei) from the configured
+        /// Works out the file created date (createdDate) and modified date (ei) from the configured
         /// options. Problems go into LzuhVZ through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
@@ -430,29 +430,29 @@ namespace ListUpdaterEngine
                             
                             // DateTime.MinValue is the marker for no date, and it is also what
                             // every failed parse leaves behind.
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             break;
                             
                         case SystemDateUpdateOptions.Custom:
                             
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             try
                             {
                                 // Custom dates are parsed with the current culture, so the same
                                 // text can give a different date on machines with different
                                 // regional settings.
-                                YU5yFZ = DateTime.Parse(fl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(fl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {
                                 createdDateError = u.akk() + ex.Message + u.akl() + fl.Metadata.FileCreatedDate + u.aaf();
-                                YU5yFZ = DateTime.MinValue;
+                                createdDate = DateTime.MinValue;
                             }
                             break;
                             
                         case SystemDateUpdateOptions.DataTableColumn:
                             
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             
                             if(fe != null)
                             {
@@ -479,17 +479,17 @@ namespace ListUpdaterEngine
                                 {
                                     if(dateTimeFormat.Trim() == "")
                                     {
-                                        YU5yFZ = DateTime.Parse(createdDateValue, CultureInfo.CurrentCulture);
+                                        createdDate = DateTime.Parse(createdDateValue, CultureInfo.CurrentCulture);
                                     }
                                     else
                                     {
-                                        YU5yFZ = DateTime.ParseExact(createdDateValue, dateTimeFormat.Trim(), CultureInfo.InvariantCulture);
+                                        createdDate = DateTime.ParseExact(createdDateValue, dateTimeFormat.Trim(), CultureInfo.InvariantCulture);
                                     }
                                 }
                                 catch(Exception ex)
                                 {
                                     createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(createdDateValue);
-                                    YU5yFZ = DateTime.MinValue;
+                                    createdDate = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
                                     // LzuhVZ and ubryP. Errors from the other branches are handled
@@ -505,7 +505,7 @@ namespace ListUpdaterEngine
                             try
                             {
                                 // For this option the created date is read from the source file
-                                // into l1yHZ, not into YU5yFZ.
+                                // into l1yHZ, not into createdDate.
                                 l1yHZ = sourceFile.__n0fc594b1c5bd7c30c6eac959();
                             }
                             catch(Exception ex)
@@ -531,8 +531,8 @@ namespace ListUpdaterEngine
                             try
                             {
                                 // The alternate is parsed with the current culture. If the parse
-                                // fails, YU5yFZ keeps whatever value it held before.
-                                YU5yFZ = DateTime.Parse(dv.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
+                                // fails, createdDate keeps whatever value it held before.
+                                createdDate = DateTime.Parse(dv.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {

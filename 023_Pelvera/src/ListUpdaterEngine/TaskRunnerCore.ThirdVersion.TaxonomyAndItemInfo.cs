@@ -485,7 +485,7 @@ namespace ListUpdaterEngine {
         private void MtVniZ(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a file) {
             y0wycZ = "";
             eh = 0d;
-            YU5yFZ = System.DateTime.Now;
+            createdDate = System.DateTime.Now;
             ei = System.DateTime.Now;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
@@ -495,7 +495,7 @@ namespace ListUpdaterEngine {
             try {
                 if (file.__ncaf97de34d89f8a7e0b0c006()) {
                     eh = file.__naca6d4e37debfe7d592652fd();
-                    YU5yFZ = file.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = file.__n0fc594b1c5bd7c30c6eac959();
                     ei = file.__nd0fc033fe0615cbd05cb88c8();
                     ew = file.RpBinZ();
                     // The text after the last '.' is used: "report.docx" gives "docx". With no
@@ -518,7 +518,7 @@ namespace ListUpdaterEngine {
         private void ZOFov(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item) {
             y0wycZ = "";
             eh = 0d;
-            YU5yFZ = System.DateTime.Now;
+            createdDate = System.DateTime.Now;
             ei = System.DateTime.Now;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
@@ -529,7 +529,7 @@ namespace ListUpdaterEngine {
                 if (item.__ncaf97de34d89f8a7e0b0c006()) {
                     // The size stays 0 for list items.
                     eh = 0d;
-                    YU5yFZ = item.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = item.__n0fc594b1c5bd7c30c6eac959();
                     ei = item.__nd0fc033fe0615cbd05cb88c8();
                     ew = item.BYp5WZ();
                     y0wycZ = ew.Substring(ew.LastIndexOf('.') + 1, ew.Length - (ew.LastIndexOf('.') + 1));
