@@ -8,9 +8,9 @@ namespace DocumentImport
 {
     public static class AppContext
     {
-        public static TaskActivityLog luoRLZ
+        public static TaskActivityLog ActivityLog
         {
-            get { return ProcessHost.luoRLZ; }
+            get { return ProcessHost.ActivityLog; }
         }
     }
 }

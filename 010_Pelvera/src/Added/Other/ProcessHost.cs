@@ -1,8 +1,8 @@
 // The task activity log that the other version's import sources (Export.Data's ImportJob and MetadataDataSet,
 // MetadataImport's ImportDocument and ExportJob) report their checks to, missing from the first commit. It is the
 // engine's: the runner that records the checks of the task being run (TaskValidator.CheckSumUpdater, which each
-// TaskRunner registers), under the names these files call it by (App.Importing.ProcessManager.Instance and .luoRLZ,
-// DocumentImport.ProcessHost.StructurePanelFlow and .luoRLZ).
+// TaskRunner registers), under the names these files call it by (App.Importing.ProcessManager.Instance and .ActivityLog,
+// DocumentImport.ProcessHost.StructurePanelFlow and .ActivityLog).
 using Pelvera.Dockit.Importing.ProcessManagement;
 
 namespace DocumentImport
@@ -40,7 +40,7 @@ namespace DocumentImport
             get { return log; }
         }
 
-        public static TaskActivityLog luoRLZ
+        public static TaskActivityLog ActivityLog
         {
             get { return log; }
         }
@@ -56,7 +56,7 @@ namespace App.Importing
             get { return DocumentImport.ProcessHost.StructurePanelFlow; }
         }
 
-        public static DocumentImport.TaskActivityLog luoRLZ
+        public static DocumentImport.TaskActivityLog ActivityLog
         {
             get { return DocumentImport.ProcessHost.StructurePanelFlow; }
         }

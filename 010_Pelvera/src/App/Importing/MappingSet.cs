@@ -44,7 +44,7 @@ namespace App.Importing
         /// classifies them when columns is null. Mode zero with ImportSelected only classifies
         /// fields. Any other mode uses the user mappings in settings: with ImportSelected they are
         /// used alone, otherwise after source columns. Each path records special fields, processed
-        /// names and unmapped fields, and reports progress through ProcessManager.luoRLZ.
+        /// names and unmapped fields, and reports progress through ProcessManager.ActivityLog.
         /// </summary>
         public MappingSet(FileIdentity identity, System.Collections.Generic.List<System.Data.DataColumn> columns, ColumnMappingSettings columnSettings, Pelvera.DocKIT.Controls.MappingSettings settings, string source, string target)
         {
@@ -306,7 +306,7 @@ namespace App.Importing
                                             // from the last field processed: awl() on success
                                             // here, awn() from the catch below.
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -342,7 +342,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -480,7 +480,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -513,7 +513,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -599,7 +599,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -632,7 +632,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -732,7 +732,7 @@ namespace App.Importing
                                         }
 
                                         ProcessManager.
-                                            luoRLZ
+                                            ActivityLog
                                             .UpdateTaskLibraryActivity
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -765,7 +765,7 @@ namespace App.Importing
 
 
                                         ProcessManager.
-                                            luoRLZ
+                                            ActivityLog
                                             .UpdateTaskLibraryActivity
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1131,7 +1131,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1164,7 +1164,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1458,7 +1458,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1491,7 +1491,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1557,7 +1557,7 @@ namespace App.Importing
                         if (!columnsReadFailed)
                         {
                             ProcessManager.
-                                luoRLZ
+                                ActivityLog
                                 .UpdateTaskLibraryActivity
                                 (
                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead,
@@ -1571,9 +1571,9 @@ namespace App.Importing
                 }
                 else
                 {
-                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
-                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
                 }
             }
             catch (Exception ex)
@@ -1584,9 +1584,9 @@ namespace App.Importing
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.aun(), ex.Message);
 
 
-                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
-                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
 
                 throw;

@@ -520,7 +520,7 @@ namespace App.Models
             }
             batchRowCount = rowCount;
             // Reported even on success, with an empty message.
-            DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DoesBatchFileExist, activityMessage);
+            DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DoesBatchFileExist, activityMessage);
             if (!hasError && batchTable != null)
             {
                 // The bkv column is required for every task type except bfo. bfo requires bsp
@@ -532,7 +532,7 @@ namespace App.Models
                 }
                 else
                 {
-                    DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cwd());
+                    DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cwd());
                     string taskType = base.__n092b58ae8835945738faf618();
                     if (taskType != null)
                     {
@@ -549,11 +549,11 @@ namespace App.Models
                             {
                                 errorMessage = Messages.cwf();
                                 hasError = true;
-                                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cwg());
+                                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cwg());
                             }
                             else
                             {
-                                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
+                                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
                             }
                         }
                         else if (taskType == Messages.bfo())
@@ -562,11 +562,11 @@ namespace App.Models
                             {
                                 errorMessage = Messages.cvr();
                                 hasError = true;
-                                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
+                                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
                             }
                             else
                             {
-                                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
+                                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
                             }
                         }
                     }
@@ -650,7 +650,7 @@ namespace App.Models
                 }
             }
             metadataRowCount = rowCount;
-            DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, activityMessage);
+            DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, activityMessage);
             if (!hasError && metadataTable != null)
             {
                 // Same rule as the batch file: bkv is required except for bfo, which needs bsp.
@@ -661,7 +661,7 @@ namespace App.Models
                 }
                 else
                 {
-                    DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
+                    DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
                     string taskType = base.__n092b58ae8835945738faf618();
                     if (taskType != null)
                     {
@@ -681,11 +681,11 @@ namespace App.Models
                             {
                                 errorMessage = Messages.cvr();
                                 hasError = true;
-                                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
+                                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
                             }
                             else
                             {
-                                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
+                                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
                             }
                         }
                     }
@@ -696,11 +696,11 @@ namespace App.Models
                     {
                         column.ColumnName = HttpUtility.HtmlDecode(column.ColumnName);
                     }
-                    DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cvu());
+                    DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cvu());
                 }
                 else
                 {
-                    DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cvv());
+                    DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cvv());
                 }
             }
             if (hasError)
@@ -1611,7 +1611,7 @@ namespace App.Models
                 {
                     errorMessage = string.Format(Messages.bkz(), filePath);
                     hasError = true;
-                    DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DoesBatchFileExist, Messages.cum());
+                    DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DoesBatchFileExist, Messages.cum());
                 }
                 else if (filePath.EndsWith(Messages.bsi(), StringComparison.InvariantCultureIgnoreCase))
                 {
@@ -1763,7 +1763,7 @@ namespace App.Models
             {
                 errorMessage = string.Format(Messages.bkz(), filePath);
                 hasError = true;
-                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
+                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
             }
             else if (filePath.EndsWith(Messages.bsi(), StringComparison.InvariantCultureIgnoreCase))
             {
@@ -1839,7 +1839,7 @@ namespace App.Models
             {
                 errorMessage = string.Format(Messages.bkz(), filePath);
                 hasError = true;
-                DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
+                DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
             }
             else if (filePath.EndsWith(Messages.bsi(), StringComparison.InvariantCultureIgnoreCase))
             {

@@ -241,7 +241,7 @@ namespace App.Models
 			{
 				str = Messages.cxn();
 				flag = true;
-				DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
+				DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
 			}
 			else
 			{
@@ -288,7 +288,7 @@ namespace App.Models
 					}
 					else
 					{
-						DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
+						DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
 						string text;
 						if ((text = base.__n092b58ae8835945738faf618()) != null)
 						{
@@ -317,11 +317,11 @@ namespace App.Models
 									{
 										str = Messages.cxo();
 										flag = true;
-										DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cwg());
+										DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cwg());
 									}
 									else
 									{
-										DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
+										DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
 									}
 								}
 							}
@@ -331,11 +331,11 @@ namespace App.Models
 								{
 									str = Messages.cxr();
 									flag = true;
-									DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
+									DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
 								}
 								else
 								{
-									DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
+									DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
 								}
 							}
 						}
@@ -407,7 +407,7 @@ namespace App.Models
 			{
 				text = Messages.cxn();
 				flag = true;
-				DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
+				DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DoesMetadataFileExist, Messages.cum());
 			}
 			else
 			{
@@ -463,11 +463,11 @@ namespace App.Models
 									{
 										text = Messages.cxo();
 										flag = true;
-										DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cwg());
+										DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cwg());
 									}
 									else
 									{
-										DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
+										DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvt());
 									}
 								}
 							}
@@ -479,7 +479,7 @@ namespace App.Models
 								{
 									text = Messages.cxp();
 									flag = true;
-									DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
+									DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, Messages.cvs());
 								}
 							}
 						}
@@ -623,18 +623,18 @@ namespace App.Models
 				str3 += Messages.cxi();
 				str4 += Messages.bgg();
 			}
-			DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.PathFieldCheck, str);
-			DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.PathFieldValidate, (str2 == "") ? Messages.cvu() : str2);
-			DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, str3);
-			DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.DestinationPathFieldValidate, (str4 == "") ? Messages.cvu() : str4);
+			DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, str);
+			DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldValidate, (str2 == "") ? Messages.cvu() : str2);
+			DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldCheck, str3);
+			DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.DestinationPathFieldValidate, (str4 == "") ? Messages.cvu() : str4);
 			// A single column is flagged under ReadMetadataFields with cxj. Any other count
 			// reports cvu.
 			if (this.metadata.Columns.Count == 1)
 			{
-				DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cxj());
+				DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cxj());
 				return;
 			}
-			DocumentImport.AppContext.luoRLZ.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cvu());
+			DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.ReadMetadataFields, Messages.cvu());
 		}
 		/// <summary>
 		/// Always replaces the job, then sets it up for the mode. It returns without starting the
