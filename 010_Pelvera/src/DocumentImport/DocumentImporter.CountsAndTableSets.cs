@@ -138,7 +138,7 @@ namespace DocumentImport
 			SYKVk = 0.0;
 			fh = 0.0;
 			fL1G9 = 0.0;
-			VQ4KzZ = 0;
+			handledItemCount = 0;
 			fi = 0;
 			fj = 0;
 			NNjy9 = 0;
@@ -736,13 +736,13 @@ namespace DocumentImport
 				{
 					// Seventeen values in the same order as the seventeen columns of S7Jev. A
 					// mismatch fails the add and is logged below.
-					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, W6a8KZ, fm, HFGYp, fb,fo);
+					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, handledItemCount, fi, fj, NNjy9, fk, fl, W6a8KZ, fm, HFGYp, fb,fo);
 					TBRI1Z = XPmaEZ;
 					et = libraryName;
 				}
 				else
 				{
-                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, W6a8KZ, fm, HFGYp, fb,fo};
+                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, handledItemCount, fi, fj, NNjy9, fk, fl, W6a8KZ, fm, HFGYp, fb,fo};
 				}
 
 				S7Jev.AcceptChanges();

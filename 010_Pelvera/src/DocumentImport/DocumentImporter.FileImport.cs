@@ -212,7 +212,7 @@ namespace DocumentImport
 
                 // Both counters are advanced before any validation. A file that fails the checks
                 // below is still counted.
-                this.VQ4KzZ += 1;
+                this.handledItemCount += 1;
                 this.SYKVk += this.cz;
                 this.cx = SourceFileData.Exists;
 

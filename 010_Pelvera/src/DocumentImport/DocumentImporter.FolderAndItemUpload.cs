@@ -634,11 +634,11 @@ namespace DocumentImport {
                                     WriteMainLogEntry();
                                 }
                             }
-                            // Writes a progress line once every 100 items, and also when VQ4KzZ is
+                            // Writes a progress line once every 100 items, and also when handledItemCount is
                             // 0.
-                            if (VQ4KzZ % 100 == 0)
+                            if (handledItemCount % 100 == 0)
                             {
-                                Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.btc(), string.Concat(Resources.ResourceStrings.btb(), VQ4KzZ.ToString()));
+                                Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.btc(), string.Concat(Resources.ResourceStrings.btb(), handledItemCount.ToString()));
                             }
                             // Writes a size line each time fh has grown by 51200 since the last
                             // line.

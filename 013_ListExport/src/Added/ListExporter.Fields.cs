@@ -617,7 +617,7 @@ namespace ListExport
         private __n9571a7e38acef1757c493517.ListNode ppyWz;
         private List<App.ExportFilters.CompositeRule> rulesCollectionObject;
         private double totalDocumentSize;
-        private int VQ4KzZ;
+        private int handledItemCount;
 
         partial class FolderExportHandler
         {

@@ -64,7 +64,7 @@ namespace ListExport
                     xe.hm = "";
                     xe.hn = "";
                     xe.hq = DateTime.Now;
-                    xe.VQ4KzZ++;
+                    xe.handledItemCount++;
                     xe.ih++;
                     xe.ia = ExportStrings.ђ();
 
@@ -740,7 +740,7 @@ namespace ListExport
                         xo.hm = "";
                         xo.hn = "";
                         xo.hq = DateTime.Now;
-                        xo.VQ4KzZ++;
+                        xo.handledItemCount++;
                         xo.ih++;
 
                         // save the file contents at the target location
@@ -1091,9 +1091,9 @@ namespace ListExport
                             }
 
                             // verify and print progress of exported item....
-                            if (xp.VQ4KzZ != 0 && (xp.VQ4KzZ % 100) == 0)
+                            if (xp.handledItemCount != 0 && (xp.handledItemCount % 100) == 0)
                             {
-                                ExportLogger.GetLogger().WriteToLog(ExportStrings.bxd(), ExportStrings.Л(), ExportStrings.Β() + xp.VQ4KzZ.ToString());
+                                ExportLogger.GetLogger().WriteToLog(ExportStrings.bxd(), ExportStrings.Л(), ExportStrings.Β() + xp.handledItemCount.ToString());
                             }
                         }
                     }

@@ -611,8 +611,8 @@ namespace ListExport
                     }
 
                     // Progress is logged once every 100 counts.
-                    if (this.pk.VQ4KzZ % 100 == 0)
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.VQ4KzZ);
+                    if (this.pk.handledItemCount % 100 == 0)
+                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.handledItemCount);
 
                 }
                 catch (Exception ex)

@@ -76,10 +76,10 @@ namespace a {
                         // oJu9V().
                         vj.bWxRE = -1;
                         string text = string.Empty;
-                        // A failure while formatting VQ4KzZ is logged and leaves text empty, so
+                        // A failure while formatting handledItemCount is logged and leaves text empty, so
                         // the status message is still written.
                         try {
-                            text = vj.VQ4KzZ.ToString();
+                            text = vj.handledItemCount.ToString();
                         } catch (Exception ex) {
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bo.Ң(), bo.ң(), ex.Message);
                         }

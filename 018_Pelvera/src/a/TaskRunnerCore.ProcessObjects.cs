@@ -534,7 +534,7 @@ namespace a
                             string fileName = sourceFile.Name;
                             // These counters are raised once per file, not per version. fk counts
                             // versions separately.
-                            VQ4KzZ++;
+                            handledItemCount++;
                             lb++;
 
                             uODUA = false;
@@ -880,7 +880,7 @@ namespace a
                             nothingExported = true;
                             eligible = true;
                             string itemName = sourceItem.Name;
-                            VQ4KzZ++;
+                            handledItemCount++;
 
                             ep = bo.cgf();
                             XPmaEZ = sourceItem.AbsoluteUrl;

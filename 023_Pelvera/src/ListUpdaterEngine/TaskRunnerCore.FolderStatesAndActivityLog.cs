@@ -959,7 +959,7 @@ namespace ListUpdaterEngine
             // the start time, which is written in every log row.
             this.SYKVk = 0;
             this.jq = 0;
-            VQ4KzZ = 0;
+            handledItemCount = 0;
             WgTMFZ = 0;
             this.jx = 0;
             this.jy = 0;
@@ -1007,7 +1007,7 @@ namespace ListUpdaterEngine
                 // The batch number is shown as ke + 1, so the first batch (ke = 0) reads as 1.
                 string percentageStatus = String.Format(Queries.BatchStatus, (this.ke + 1).ToString(), this.kf.ToString());
 
-                string successTextInfo = String.Format(Queries.ExportTraceText, VQ4KzZ.ToString(), jz.ToString());
+                string successTextInfo = String.Format(Queries.ExportTraceText, handledItemCount.ToString(), jz.ToString());
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
                 string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
 

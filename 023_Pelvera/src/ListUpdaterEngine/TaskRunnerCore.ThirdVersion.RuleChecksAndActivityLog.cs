@@ -707,7 +707,7 @@ namespace ListUpdaterEngine
         {
             SYKVk = 0d;
             hg = 0d;
-            VQ4KzZ = 0;
+            handledItemCount = 0;
             WgTMFZ = 0;
             hh = 0;
             hi = 0;

@@ -381,10 +381,10 @@ namespace Pelvera.SPListX.Exporting
                         }                        
                     }                                                                                 
                     
-                    // Writes a progress entry every 100 on mj.VQ4KzZ; a count of 0 also matches.
-                    if (mj.VQ4KzZ % 100 == 0)
+                    // Writes a progress entry every 100 on mj.handledItemCount; a count of 0 also matches.
+                    if (mj.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.VQ4KzZ.ToString());
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
@@ -1178,10 +1178,10 @@ namespace Pelvera.SPListX.Exporting
                         }                        
                     }                    
                     
-                    // Writes a progress entry every 100 on ne.VQ4KzZ, including at 0.
-                    if (ne.VQ4KzZ % 100 == 0)
+                    // Writes a progress entry every 100 on ne.handledItemCount, including at 0.
+                    if (ne.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.VQ4KzZ.ToString());
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)

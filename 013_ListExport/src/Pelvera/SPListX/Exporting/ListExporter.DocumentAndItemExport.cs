@@ -89,7 +89,7 @@ namespace Pelvera.SPListX.Exporting
                             // here, and the outer catch logs it as a failure with code -7.
                             file = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;   
 
-                            VQ4KzZ++;  
+                            handledItemCount++;  
                             lq++;  
                               
                             kr = bg.ayk();
@@ -653,7 +653,7 @@ namespace Pelvera.SPListX.Exporting
                 try
                 {
 
-                    VQ4KzZ++;  
+                    handledItemCount++;  
                     lq++;  
 
 

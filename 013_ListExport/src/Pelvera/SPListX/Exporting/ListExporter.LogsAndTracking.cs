@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
             SYKVk = 0;
             lp = 0;
             lw = 0;
-            VQ4KzZ = 0;
+            handledItemCount = 0;
             lu = 0;
             lv = 0;
             lx = 0;
@@ -613,14 +613,14 @@ namespace Pelvera.SPListX.Exporting
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
                     ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
                     ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky};
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky};
                 }
                 S7Jev.AcceptChanges();
                 ke.AcceptChanges();

@@ -511,7 +511,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Progress is logged whenever the runner's counter is a multiple of 100, for
                     // example at 100, 200 and 300. It is also logged at 0.
-                    if (tx.VQ4KzZ % 100 == 0)
+                    if (tx.handledItemCount % 100 == 0)
                     {
                         __n0f2a9dcd9667be9004505617
                                      .eWkNW()
@@ -519,7 +519,7 @@ namespace Pelvera.SPListX.Exporting
                                          bg.abe(),
                                          bg.abb(),
                                          bg.abf()
-                                         + tx.VQ4KzZ.ToString()
+                                         + tx.handledItemCount.ToString()
                                      );
                     }
                 }

@@ -561,7 +561,7 @@ namespace Pelvera.SPListX.Exporting
                 try
                 {
                     t_ItemSPListX = (ExportItem)p_itemObject;
-                    this.VQ4KzZ++;
+                    this.handledItemCount++;
                     this.ev++;
                     this.dw = b.ar.afp();
                     this.dx = (this.fz.FileOptions.ExportPhysicalFile) ? b.ar.afq() : b.ar.aff();

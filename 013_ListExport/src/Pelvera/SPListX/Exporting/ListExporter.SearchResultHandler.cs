@@ -62,8 +62,8 @@ namespace Pelvera.SPListX.Exporting
 							tc.kw = "";
 							tc.kx = "";
 							tc.la = DateTime.Now;
-							// VQ4KzZ and lq count attempts, while lw counts successful downloads.
-							tc.VQ4KzZ++;
+							// handledItemCount and lq count attempts, while lw counts successful downloads.
+							tc.handledItemCount++;
 							tc.lq++;
 
 							// creating empty file

@@ -214,10 +214,10 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// A progress line is logged every 100 attempts, never at zero.
-					if ((td.VQ4KzZ != 0)
-						&& (td.VQ4KzZ % 100 == 0))
+					if ((td.handledItemCount != 0)
+						&& (td.handledItemCount % 100 == 0))
 					{
-						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.VQ4KzZ);
+						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.handledItemCount);
 					}
 				}
 				catch (Exception caught)
