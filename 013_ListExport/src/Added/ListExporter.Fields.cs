@@ -595,7 +595,7 @@ namespace ListExport
         private string gc;
         private int GfrrfZ;
         private ExportModel.RemoteClientFactory hd;
-        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b iRmysZ;
+        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b listColumns;
         private bool isAccountExportExceeded;
         private bool isItemSkipped;
         private string itemAppendedPath;

@@ -282,7 +282,7 @@ namespace ListExport
                                 KSsPu = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 strListname = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 E1WXf = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
+                                listColumns = drDtpZ.__nec6e1c77fb34b500939e1aa0();
                                 App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = drDtpZ.b3xyB();
                                 App.ExportFilters.CamlRuleBuilder.VersionMode = drDtpZ.__n44743630dc4ac83e8f128480();
                                 // CreateRootFolder is forced to true while this list is exported;

@@ -421,7 +421,7 @@ namespace ListExport
                             {
                                 if (queryString[i].Contains(rule.InternalRule.TrimEnd(charArray)))
                                 {
-                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, iRmysZ, ref IsStarted);
+                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, listColumns, ref IsStarted);
                                 }
                                 else
                                 {
@@ -438,7 +438,7 @@ namespace ListExport
                                     }
                                     condition = null;
                                     folderConditionValue = null;
-                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, iRmysZ, ref IsStarted);
+                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, listColumns, ref IsStarted);
                                 }
                             }
 
@@ -491,7 +491,7 @@ namespace ListExport
                         else
                         {
                             ge = new List<c.w>();
-                            c.NameNormalizer.st(rules, ref ListUrl, iRmysZ, ref IsStarted);
+                            c.NameNormalizer.st(rules, ref ListUrl, listColumns, ref IsStarted);
                             return;
                         }
                     }
@@ -529,9 +529,9 @@ namespace ListExport
                 {
                     string queryName = string.Empty, valueToreplace = string.Empty;
                     c.NameNormalizer.sp(rule.DisplayRule, ref queryName, ref valueToreplace);
-                    // Cast throws if any element of iRmysZ is not a FieldMapping. When several
+                    // Cast throws if any element of listColumns is not a FieldMapping. When several
                     // mappings match, only the first is used.
-                    var provPropQuery = iRmysZ.Cast<FieldMapping>().Where(mapping => mapping.d9C62wZ().Equals(queryName));
+                    var provPropQuery = listColumns.Cast<FieldMapping>().Where(mapping => mapping.d9C62wZ().Equals(queryName));
                     if (provPropQuery.Count() > 0)
                     {
                         // When the mapped name equals ajr, ignoring case, the ajh token is

@@ -651,7 +651,7 @@ namespace ListExport
                                 KSsPu = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 listUrl = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 ListRootUrl = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
+                                listColumns = drDtpZ.__nec6e1c77fb34b500939e1aa0();
                                 // These static fields on NameNormalizer are overwritten for each
                                 // list, so they always refer to the list currently being exported.
                                 c.NameNormalizer.jYmgP = drDtpZ.b3xyB();

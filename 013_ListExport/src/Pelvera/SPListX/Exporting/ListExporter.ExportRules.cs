@@ -50,7 +50,7 @@ namespace Pelvera.SPListX.Exporting
                             // clImz. Both are passed by ref, so their state carries over to the
                             // next iteration.
                             b.x.rd(rulesEntry, ref currentRule, ref currentGroup, ref clImz,
-                                                 iRmysZ);
+                                                 listColumns);
                         }
                         else
                         {
@@ -74,7 +74,7 @@ namespace Pelvera.SPListX.Exporting
                             currentGroup = null;
 
                             b.x.rd(rulesEntry, ref currentRule, ref currentGroup, ref clImz,
-                                     iRmysZ);
+                                     listColumns);
                         }
                     }
                     // The last group is never closed inside the loop, so any pending group is
@@ -138,7 +138,7 @@ namespace Pelvera.SPListX.Exporting
                     // he is reset here as well, so a run without groups does not keep groups from
                     // an earlier run.
                     he = new List<b.o>();
-                    b.x.rk(rules, ref clImz, iRmysZ);
+                    b.x.rk(rules, ref clImz, listColumns);
                 }
             }
             catch (Exception ex)

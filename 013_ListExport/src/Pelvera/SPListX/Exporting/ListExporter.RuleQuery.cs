@@ -895,7 +895,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 if (andArray[counter].Contains(rule.InternalRule.TrimEnd(splitChars)))
                                 {
-                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, iRmysZ, ref hn);
+                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, listColumns, ref hn);
                                 }
                                 else
                                 {
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     andOperater = null;
                                     joinOperater = null;
-                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, iRmysZ, ref hn);
+                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, listColumns, ref hn);
                                 }
                             }
                             if (joinOperater != null)
@@ -957,7 +957,7 @@ namespace Pelvera.SPListX.Exporting
                             gr = new List<b.f>();
                             // No group separator in the expression, so ty builds the query from
                             // the whole rule list in one pass.
-                            b.ae.ty(rules, ref clImz, iRmysZ, ref hn);
+                            b.ae.ty(rules, ref clImz, listColumns, ref hn);
                         }
 
                         return;
@@ -988,7 +988,7 @@ namespace Pelvera.SPListX.Exporting
                     // Each rule's placeholder yt is replaced by the matching field's GetInternalName()
                     // value when a field matches. Otherwise it is replaced by the eventValue
                     // parsed from the rule.
-                    IEnumerable<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> field = iRmysZ.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>().Where(ruleFilter.ZJmZmZ);
+                    IEnumerable<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> field = listColumns.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>().Where(ruleFilter.ZJmZmZ);
                     if (field.Count() > 0)
                     {
                         clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().GetInternalName());

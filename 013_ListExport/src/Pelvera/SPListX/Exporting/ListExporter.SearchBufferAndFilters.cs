@@ -956,7 +956,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (drDtpZ != null)
                                 {
                                     jwXnRZ();
-                                    iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
+                                    listColumns = drDtpZ.__nec6e1c77fb34b500939e1aa0();
                                     b.x.jYmgP = drDtpZ.b3xyB();
                                     b.x.baf = drDtpZ.__n44743630dc4ac83e8f128480();
                                     b.x.bae = drDtpZ.GetWeb();

@@ -83,7 +83,7 @@ namespace Pelvera.SPListX.Exporting
                                 parserTree = null;
                                 booleanExpression = null;
                             }
-                            b.f.bo(exportRule, ref parserTree, ref booleanExpression, ref clImz, iRmysZ, ref io);
+                            b.f.bo(exportRule, ref parserTree, ref booleanExpression, ref clImz, listColumns, ref io);
                         }
                         if (booleanExpression != null)
                         {
@@ -131,7 +131,7 @@ namespace Pelvera.SPListX.Exporting
                     else
                     {
                         this.jr = new System.Collections.Generic.List<b.i>();
-                        b.f.bw(rules, ref clImz, iRmysZ, ref io);
+                        b.f.bw(rules, ref clImz, listColumns, ref io);
                     }
                 }
                 else
@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // A field with a matching display name has its name replaced in the query
                         // by the internal name from GetInternalName. Otherwise the rule's own text is used.
-                        var matches = from field in iRmysZ.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>() where field.EvJwZ() == fieldName select field;
+                        var matches = from field in listColumns.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>() where field.EvJwZ() == fieldName select field;
                         if (matches.Count() > 0)
                         {
                             clImz = clImz.Replace(fieldName, matches.FirstOrDefault().GetInternalName());
