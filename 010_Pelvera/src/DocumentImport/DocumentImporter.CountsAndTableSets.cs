@@ -196,7 +196,7 @@ namespace DocumentImport
 		{
 			get
 			{
-				return KBiSCZ;
+				return logDataSet;
 			}
 		}
 		#endregion
@@ -205,7 +205,7 @@ namespace DocumentImport
 
 		private void CreateDataTables()
 		{
-			KBiSCZ = new DataSet(Resources.ResourceStrings.cgs());
+			logDataSet = new DataSet(Resources.ResourceStrings.cgs());
 			Q1G7D = new DataTable(Resources.ResourceStrings.cgt());
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgu(), typeof(bool), "", MappingType.Attribute));
@@ -227,9 +227,9 @@ namespace DocumentImport
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.chc(), typeof(bool), "", MappingType.Attribute));
 
-			KBiSCZ.Tables.Add(Q1G7D);
-			KBiSCZ.Tables.Add(uGStPZ);
-			KBiSCZ.Tables.Add(lOsF0Z);
+			logDataSet.Tables.Add(Q1G7D);
+			logDataSet.Tables.Add(uGStPZ);
+			logDataSet.Tables.Add(lOsF0Z);
 
 			// The primary key is what lets AddLibraryEntry look a library up with Rows.Find.
 			Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[Resources.ResourceStrings.avu()] };
@@ -240,8 +240,8 @@ namespace DocumentImport
 			dr1.Nested = true;
 			DataRelation dr2 = new DataRelation(Resources.ResourceStrings.che(), Q1G7D.Columns[Resources.ResourceStrings.avu()], lOsF0Z.Columns[Resources.ResourceStrings.cha()], true);
 			dr2.Nested = true;
-			KBiSCZ.Relations.Add(dr1);
-			KBiSCZ.Relations.Add(dr2);
+			logDataSet.Relations.Add(dr1);
+			logDataSet.Relations.Add(dr2);
 		}
 
 		private void PushListUpdates()
@@ -403,7 +403,7 @@ namespace DocumentImport
 				// The file is written as UTF-16 (Encoding.Unicode) and replaces any earlier file
 				// at that path.
 				writer = new XmlTextWriter(bm + Resources.ResourceStrings.cgd(), System.Text.Encoding.Unicode);
-				KBiSCZ.WriteXml(writer);
+				logDataSet.WriteXml(writer);
 			}
 			catch (Exception ex)
 			{

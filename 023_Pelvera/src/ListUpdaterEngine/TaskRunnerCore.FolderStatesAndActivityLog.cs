@@ -1140,7 +1140,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return KBiSCZ;
+                return logDataSet;
             }
         }
 
@@ -1151,14 +1151,14 @@ namespace ListUpdaterEngine
         {
             // Creates a new LibrarySettings object on each call and copies its parts into separate
             // fields, so those fields refer to this new object's members.
-            KBiSCZ = new LibrarySettings();
-            this.je = KBiSCZ.ExportLibraryPair;
+            logDataSet = new LibrarySettings();
+            this.je = logDataSet.ExportLibraryPair;
 
-            Q1G7D = KBiSCZ.Library;
-            UwP4Y = KBiSCZ.AssociatedField;
-            lOsF0Z = KBiSCZ.ContentType;
-            this.jf = KBiSCZ.LibraryColumn;
-            this.jg = KBiSCZ.ExternalContentType;
+            Q1G7D = logDataSet.Library;
+            UwP4Y = logDataSet.AssociatedField;
+            lOsF0Z = logDataSet.ContentType;
+            this.jf = logDataSet.LibraryColumn;
+            this.jg = logDataSet.ExternalContentType;
         }
     }
 }

@@ -843,7 +843,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Library settings of the task
         /// </summary>
-        public Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings aww { get { return KBiSCZ; } }
+        public Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings aww { get { return logDataSet; } }
 
         /// <summary>
         /// Create empty library settings
@@ -851,15 +851,15 @@ namespace ListUpdaterEngine
         private void lt()
         {
             // The table fields below point into the new dataset, so they must be refreshed
-            // whenever KBiSCZ is replaced.
-            KBiSCZ = new Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings();
+            // whenever logDataSet is replaced.
+            logDataSet = new Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings();
 
-            gt = KBiSCZ.ExportLibraryPair;
-            Q1G7D = KBiSCZ.Library;
-            UwP4Y = KBiSCZ.AssociatedField;
-            lOsF0Z = KBiSCZ.ContentType;
-            gu = KBiSCZ.LibraryColumn;
-            gv = KBiSCZ.ExternalContentType;
+            gt = logDataSet.ExportLibraryPair;
+            Q1G7D = logDataSet.Library;
+            UwP4Y = logDataSet.AssociatedField;
+            lOsF0Z = logDataSet.ContentType;
+            gu = logDataSet.LibraryColumn;
+            gv = logDataSet.ExternalContentType;
         }
 
         /// <summary>

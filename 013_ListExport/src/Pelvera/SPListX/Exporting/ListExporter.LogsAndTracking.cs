@@ -310,7 +310,7 @@ namespace Pelvera.SPListX.Exporting
         #region Model Properties
         public DataSet bqq
         {
-            get { return KBiSCZ; }
+            get { return logDataSet; }
         }
 
         #endregion Model Properties
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
         {
             // This builds one parent table, Q1G7D, keyed by the list identifier, with four child
             // tables linked to it through nested relations.
-            KBiSCZ = new DataSet(bg.ajb());
+            logDataSet = new DataSet(bg.ajb());
             Q1G7D = new DataTable(bg.ψ());
             Q1G7D.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             Q1G7D.Columns.Add(new DataColumn(bg.ajc(), typeof(bool), "", MappingType.Attribute));
@@ -360,11 +360,11 @@ namespace Pelvera.SPListX.Exporting
             kk.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
-            KBiSCZ.Tables.Add(Q1G7D);
-            KBiSCZ.Tables.Add(uGStPZ);
-            KBiSCZ.Tables.Add(lOsF0Z);
-            KBiSCZ.Tables.Add(kj);
-            KBiSCZ.Tables.Add(kk);
+            logDataSet.Tables.Add(Q1G7D);
+            logDataSet.Tables.Add(uGStPZ);
+            logDataSet.Tables.Add(lOsF0Z);
+            logDataSet.Tables.Add(kj);
+            logDataSet.Tables.Add(kk);
             // The primary key is what lets AddListColumnInformation find an existing list row with
             // Rows.Find.
             Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[bg.aan()] };
@@ -383,10 +383,10 @@ namespace Pelvera.SPListX.Exporting
             DataRelation relation3 = new DataRelation(bg.ajv(), Q1G7D.Columns[bg.aan()], kk.Columns[bg.ajl()], true);
             relation3.Nested = true;
 
-            KBiSCZ.Relations.Add(relation);
-            KBiSCZ.Relations.Add(relation1);
-            KBiSCZ.Relations.Add(relation2);
-            KBiSCZ.Relations.Add(relation3);
+            logDataSet.Relations.Add(relation);
+            logDataSet.Relations.Add(relation1);
+            logDataSet.Relations.Add(relation2);
+            logDataSet.Relations.Add(relation3);
         }
 
         /// <summary>
@@ -496,7 +496,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The file is written as UTF-16 (Encoding.Unicode) in the folder gd.
                 writer = new XmlTextWriter(gd + bg.ait(), Encoding.Unicode);
-                KBiSCZ.WriteXml(writer);
+                logDataSet.WriteXml(writer);
             }
             catch (Exception ex)
             {
