@@ -214,21 +214,21 @@ namespace DocumentImport
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgw(), typeof(bool), "", MappingType.Attribute));
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgx(), typeof(string), "", MappingType.Attribute));
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgy(), typeof(string), "", MappingType.Attribute));
-			uGStPZ = new DataTable(Resources.ResourceStrings.cgz());
+			logColumnTable = new DataTable(Resources.ResourceStrings.cgz());
 			// The parent key column is Hidden because nesting already places the row under its
 			// parent in the XML.
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.cha(), typeof(string), "", MappingType.Hidden));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.aza(), typeof(string), "", MappingType.Attribute));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.chb(), typeof(bool), "", MappingType.Attribute));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.bmy(), typeof(bool), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cha(), typeof(string), "", MappingType.Hidden));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.aza(), typeof(string), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.chb(), typeof(bool), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.bmy(), typeof(bool), "", MappingType.Attribute));
 			lOsF0Z = new DataTable(Resources.ResourceStrings.bes());
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.cha(), typeof(string), "", MappingType.Hidden));
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.chc(), typeof(bool), "", MappingType.Attribute));
 
 			logDataSet.Tables.Add(Q1G7D);
-			logDataSet.Tables.Add(uGStPZ);
+			logDataSet.Tables.Add(logColumnTable);
 			logDataSet.Tables.Add(lOsF0Z);
 
 			// The primary key is what lets AddLibraryEntry look a library up with Rows.Find.
@@ -236,7 +236,7 @@ namespace DocumentImport
 			// With constraints on, a foreign key is created, so a child row must name a parent key
 			// that already exists. That is why the parent row is added first. Nested makes
 			// WriteXml put child rows inside their parent element.
-			DataRelation dr1 = new DataRelation(Resources.ResourceStrings.chd(), Q1G7D.Columns[Resources.ResourceStrings.avu()], uGStPZ.Columns[Resources.ResourceStrings.cha()], true);
+			DataRelation dr1 = new DataRelation(Resources.ResourceStrings.chd(), Q1G7D.Columns[Resources.ResourceStrings.avu()], logColumnTable.Columns[Resources.ResourceStrings.cha()], true);
 			dr1.Nested = true;
 			DataRelation dr2 = new DataRelation(Resources.ResourceStrings.che(), Q1G7D.Columns[Resources.ResourceStrings.avu()], lOsF0Z.Columns[Resources.ResourceStrings.cha()], true);
 			dr2.Nested = true;
@@ -356,13 +356,13 @@ namespace DocumentImport
                             {
                                 // A failure on one column is caught inside the loop so the
                                 // remaining columns are still recorded.
-                                uGStPZ.Rows.Add(library.deu, column.ColumnName, field.Kind, true, field.IsEnabled);
+                                logColumnTable.Rows.Add(library.deu, column.ColumnName, field.Kind, true, field.IsEnabled);
                             }
                             else
                             {
                                 // A column with no mapped field is still recorded, with an empty
                                 // kind and both flags false, and the mismatch is logged.
-                                uGStPZ.Rows.Add(library.deu, column.ColumnName, "", false, false);
+                                logColumnTable.Rows.Add(library.deu, column.ColumnName, "", false, false);
                                 LogLibraryActivity(TaskLibraryActivityType.LibraryColumnUnMatch, library.deu, column.ColumnName);
                             }
                         }
@@ -383,7 +383,7 @@ namespace DocumentImport
 
                     // Accepting changes marks all new rows as unchanged.
                     Q1G7D.AcceptChanges();
-                    uGStPZ.AcceptChanges();
+                    logColumnTable.AcceptChanges();
                     lOsF0Z.AcceptChanges();
 
 					existingRow = null;

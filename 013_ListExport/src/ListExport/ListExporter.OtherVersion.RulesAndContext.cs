@@ -205,9 +205,9 @@ namespace ListExport
             }
             finally
             {
-                // Unlike ShouldExportItem, CurrentRow is cleared here only when uGStPZ is not
+                // Unlike ShouldExportItem, CurrentRow is cleared here only when logColumnTable is not
                 // null.
-                if (uGStPZ != null)
+                if (logColumnTable != null)
                 {
                     CurrentRow = null;
                 }
@@ -342,7 +342,7 @@ namespace ListExport
             }
             finally
             {
-                if (uGStPZ != null)
+                if (logColumnTable != null)
                 {
                     CurrentRow = null;
                 }

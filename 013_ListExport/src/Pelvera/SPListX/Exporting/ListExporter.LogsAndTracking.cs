@@ -342,12 +342,12 @@ namespace Pelvera.SPListX.Exporting
             kj.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             kj.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
 
-            uGStPZ = new DataTable(bg.ajn());
-            uGStPZ.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
-            uGStPZ.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
-            uGStPZ.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
-            uGStPZ.Columns.Add(new DataColumn(bg.ajo(), typeof(bool), "", MappingType.Attribute));
-            uGStPZ.Columns.Add(new DataColumn(bg.ajp(), typeof(bool), "", MappingType.Attribute));
+            logColumnTable = new DataTable(bg.ajn());
+            logColumnTable.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
+            logColumnTable.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            logColumnTable.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
+            logColumnTable.Columns.Add(new DataColumn(bg.ajo(), typeof(bool), "", MappingType.Attribute));
+            logColumnTable.Columns.Add(new DataColumn(bg.ajp(), typeof(bool), "", MappingType.Attribute));
 
             lOsF0Z = new DataTable(bg.г());
             lOsF0Z.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
@@ -361,7 +361,7 @@ namespace Pelvera.SPListX.Exporting
             kk.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
             logDataSet.Tables.Add(Q1G7D);
-            logDataSet.Tables.Add(uGStPZ);
+            logDataSet.Tables.Add(logColumnTable);
             logDataSet.Tables.Add(lOsF0Z);
             logDataSet.Tables.Add(kj);
             logDataSet.Tables.Add(kk);
@@ -371,7 +371,7 @@ namespace Pelvera.SPListX.Exporting
             // Passing true creates a foreign-key constraint, so a child row whose link value has
             // no parent row in Q1G7D is rejected. Nested makes the child rows appear inside their
             // parent element in the XML.
-            DataRelation relation = new DataRelation(bg.ajs(), Q1G7D.Columns[bg.aan()], uGStPZ.Columns[bg.ajl()], true);
+            DataRelation relation = new DataRelation(bg.ajs(), Q1G7D.Columns[bg.aan()], logColumnTable.Columns[bg.ajl()], true);
             relation.Nested = true;
 
             DataRelation relation1 = new DataRelation(bg.ajt(), Q1G7D.Columns[bg.aan()], lOsF0Z.Columns[bg.ajl()], true);
@@ -417,9 +417,9 @@ namespace Pelvera.SPListX.Exporting
                                 // A selected column with no format is still recorded, under its
                                 // own name with a fixed type text and a false flag.
                                 if (format == null)
-                                    uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
+                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
                                 else
-                                    uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.__nb0abfb095c5eae6afe17cf63(), true);
+                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.__nb0abfb095c5eae6afe17cf63(), true);
                             }
 
                         }
@@ -429,7 +429,7 @@ namespace Pelvera.SPListX.Exporting
                             // columns are exported.
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in br3p0Z.bqy)
                             {
-                                uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
+                                logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
                             }
                         }
 
@@ -465,7 +465,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     // AcceptChanges marks all rows as unchanged after each list is added.
                     Q1G7D.AcceptChanges();
-                    uGStPZ.AcceptChanges();
+                    logColumnTable.AcceptChanges();
                     lOsF0Z.AcceptChanges();
                     kj.AcceptChanges();
                     kk.AcceptChanges();

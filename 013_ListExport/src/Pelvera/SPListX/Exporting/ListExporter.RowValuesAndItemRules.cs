@@ -675,9 +675,9 @@ namespace Pelvera.SPListX.Exporting
             }
             finally
             {
-                // The row is only discarded when uGStPZ is set. Otherwise the next object reuses
+                // The row is only discarded when logColumnTable is set. Otherwise the next object reuses
                 // the row and keeps any values not overwritten.
-                if (uGStPZ != null)
+                if (logColumnTable != null)
                 {
                     qFzLeZ = null;
                 }
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
             }
             finally
             {
-                if (uGStPZ != null)
+                if (logColumnTable != null)
                 {
                     qFzLeZ = null;
                 }
