@@ -621,14 +621,14 @@ namespace ListExport
                             List<string> columnNames = new List<string>() { ExportStrings.м(), ExportStrings.н(), ExportStrings.о() };
 
                             // create an new metadata column for the 'source path'
-                            xe.ESVwgZ = xe.A8vZiZ.SA5KrZ(ExportStrings.м(), ExportStrings.п(), true);
+                            xe.ESVwgZ = xe.A8vZiZ.AddColumn(ExportStrings.м(), ExportStrings.п(), true);
 
                             // check if the exporting actions has configured to download physical file
                             if (xe.ExportSettings.FileOptions.ExportPhysicalFile)
                             {
                                 // create a new metadata column for the 'target path'
                                 columnNames.Insert(1, ExportStrings.р());
-                                xe.KnaehZ = xe.A8vZiZ.SA5KrZ(ExportStrings.р(), ExportStrings.п(), true);
+                                xe.KnaehZ = xe.A8vZiZ.AddColumn(ExportStrings.р(), ExportStrings.п(), true);
                             }
 
                             // The header column order set here must match the order in which

@@ -729,32 +729,32 @@ namespace Pelvera.SPListX.Exporting
 					A8vZiZ.AlternateHeaders = hc.AlternateHeaders;
 
 					// Create the base data columns.
-					hh = A8vZiZ.SA5KrZ(be.ahf(), be.adm(), true);
+					hh = A8vZiZ.AddColumn(be.ahf(), be.adm(), true);
 					// The third argument is true only for the base columns. The later optional
 					// columns pass false.
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() == 1)
 					{
-						hj = A8vZiZ.SA5KrZ(be.Ђ(), be.adm(), true);
+						hj = A8vZiZ.AddColumn(be.Ђ(), be.adm(), true);
 					}
 					if (item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						h0iKuZ = A8vZiZ.SA5KrZ(be.azy(), be.adm(), false);
-						hm = A8vZiZ.SA5KrZ(be.aab(), be.adm(), false);
+						h0iKuZ = A8vZiZ.AddColumn(be.azy(), be.adm(), false);
+						hm = A8vZiZ.AddColumn(be.aab(), be.adm(), false);
 					}
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						hl = A8vZiZ.SA5KrZ(be.azz(), be.adm(), false);
+						hl = A8vZiZ.AddColumn(be.azz(), be.adm(), false);
 					}
-					hk = A8vZiZ.SA5KrZ(be.baa(), be.adm(), false);
+					hk = A8vZiZ.AddColumn(be.baa(), be.adm(), false);
 
 					// Create the permission columns.
 					if (hc.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
 					{
-						hi = A8vZiZ.SA5KrZ(be.ayx(), be.adm(), false);
+						hi = A8vZiZ.AddColumn(be.ayx(), be.adm(), false);
 
 						if (hc.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = A8vZiZ.SA5KrZ(be.ayy(), be.adm(), false);
+							E9JvAZ = A8vZiZ.AddColumn(be.ayy(), be.adm(), false);
 						}
 					}
 

@@ -428,28 +428,28 @@ namespace Pelvera.SPListX.Exporting
                 try
                 {
                     A8vZiZ.AlternateHeaders = fz.AlternateHeaders;
-                    ge = A8vZiZ.SA5KrZ(b.ar.acl(), b.ar.vn(), true);
+                    ge = A8vZiZ.AddColumn(b.ar.acl(), b.ar.vn(), true);
                     if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() == 1))
                     {
-                        gg = A8vZiZ.SA5KrZ(b.ar.acm(), b.ar.vn(), true);
+                        gg = A8vZiZ.AddColumn(b.ar.acm(), b.ar.vn(), true);
                     }
                     if (listInfo.__n44743630dc4ac83e8f128480() != 1)
                     {
-                        h0iKuZ = A8vZiZ.SA5KrZ(b.ar.acn(), b.ar.vn(), false);
-                        gj = A8vZiZ.SA5KrZ(b.ar.Е(), b.ar.vn(), false);
+                        h0iKuZ = A8vZiZ.AddColumn(b.ar.acn(), b.ar.vn(), false);
+                        gj = A8vZiZ.AddColumn(b.ar.Е(), b.ar.vn(), false);
                     }
                     if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() != 1))
                     {
-                        gi = A8vZiZ.SA5KrZ(b.ar.aco(), b.ar.vn(), false);
+                        gi = A8vZiZ.AddColumn(b.ar.aco(), b.ar.vn(), false);
                     }
-                    gh = A8vZiZ.SA5KrZ(b.ar.acp(), b.ar.vn(), false);
+                    gh = A8vZiZ.AddColumn(b.ar.acp(), b.ar.vn(), false);
 
                     if ((fz.PermissionOptions.ExportPermission) && (ppyWz.__n3bb7b983834f2523ff7a01f9()))
                     {
-                        gf = A8vZiZ.SA5KrZ(b.ar.acq(), b.ar.vn(), false);
+                        gf = A8vZiZ.AddColumn(b.ar.acq(), b.ar.vn(), false);
                         if (fz.PermissionOptions.CreateInheritedColumn)
                         {
-                            E9JvAZ = A8vZiZ.SA5KrZ(b.ar.acr(), b.ar.vn(), false);
+                            E9JvAZ = A8vZiZ.AddColumn(b.ar.acr(), b.ar.vn(), false);
                         }
                     }
 

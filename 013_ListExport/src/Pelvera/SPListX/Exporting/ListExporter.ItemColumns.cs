@@ -30,41 +30,41 @@ namespace Pelvera.SPListX.Exporting
 					// Column handles must be created before B9bLt registers the field columns, so
 					// they come first in the output. The third argument differs per column and is
 					// left as each call passes it.
-					ic = A8vZiZ.SA5KrZ(bg.afa(), bg.з(), true);
+					ic = A8vZiZ.AddColumn(bg.afa(), bg.з(), true);
 					// The physical file path column exists only for libraries (context level 1),
 					// while ih is created only for lists. WriteItem writes to ih without that
 					// check.
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() == 1)
 					{
-						ie = A8vZiZ.SA5KrZ(bg.afe(), bg.з(), true);
+						ie = A8vZiZ.AddColumn(bg.afe(), bg.з(), true);
 					}
-					h0iKuZ = A8vZiZ.SA5KrZ(bg.brg(), bg.з(), false);
-					ii = A8vZiZ.SA5KrZ(bg.awl(), bg.з(), false);
+					h0iKuZ = A8vZiZ.AddColumn(bg.brg(), bg.з(), false);
+					ii = A8vZiZ.AddColumn(bg.awl(), bg.з(), false);
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() != 1)
 					{
 						if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableAttachmentPackaging)
 						{
-							ih = A8vZiZ.SA5KrZ(bg.awm(), bg.з(), true);
+							ih = A8vZiZ.AddColumn(bg.awm(), bg.з(), true);
 						}
 						else
 						{
-							ih = A8vZiZ.SA5KrZ(bg.awm(), bg.з(), false);
+							ih = A8vZiZ.AddColumn(bg.awm(), bg.з(), false);
 						}
 					}
-					ig = A8vZiZ.SA5KrZ(bg.awn(), bg.з(), false);
+					ig = A8vZiZ.AddColumn(bg.awn(), bg.з(), false);
 					if (hw.Metadata.MetadataType == MetadataOptions.MetadataTypeOptions.Item && hw.Metadata.ExportMetadataColumns == MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined)
 					{
-						ij = A8vZiZ.SA5KrZ(bg.aax(), bg.alj(), false);
-						ik = A8vZiZ.SA5KrZ(bg.Й(), bg.alj(), false);
-						il = A8vZiZ.SA5KrZ(bg.avc(), bg.aoe(), false);
-						im = A8vZiZ.SA5KrZ(bg.avb(), bg.aoe(), false);
+						ij = A8vZiZ.AddColumn(bg.aax(), bg.alj(), false);
+						ik = A8vZiZ.AddColumn(bg.Й(), bg.alj(), false);
+						il = A8vZiZ.AddColumn(bg.avc(), bg.aoe(), false);
+						im = A8vZiZ.AddColumn(bg.avb(), bg.aoe(), false);
 					}
 					if (hw.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
 					{
-						id = A8vZiZ.SA5KrZ(bg.auv(), bg.з(), false);
+						id = A8vZiZ.AddColumn(bg.auv(), bg.з(), false);
 						if (hw.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = A8vZiZ.SA5KrZ(bg.auw(), bg.з(), false);
+							E9JvAZ = A8vZiZ.AddColumn(bg.auw(), bg.з(), false);
 						}
 					}
 					A8vZiZ.B9bLt(br3p0Z.bqy.GetEnumerator());

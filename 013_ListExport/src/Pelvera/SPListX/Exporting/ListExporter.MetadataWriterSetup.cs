@@ -79,11 +79,11 @@ namespace Pelvera.SPListX.Exporting
 						if (st.A8vZiZ != null)
 						{
 							List<string> lstMetadataHeaders = new List<string>() { bg.afa(), bg.afb(), bg.afc() };
-							st.ESVwgZ = st.A8vZiZ.SA5KrZ(bg.afa(), bg.afd(), true);
+							st.ESVwgZ = st.A8vZiZ.AddColumn(bg.afa(), bg.afd(), true);
 							if (st.hw.FileOptions.ExportPhysicalFile)
 							{
 								lstMetadataHeaders.Insert(1, bg.afe());
-								st.KnaehZ = st.A8vZiZ.SA5KrZ(bg.afe(), bg.afd(), true);
+								st.KnaehZ = st.A8vZiZ.AddColumn(bg.afe(), bg.afd(), true);
 							}
 							st.A8vZiZ.FBTW2Z = lstMetadataHeaders;
 							st.A8vZiZ.B9bLt(null);
