@@ -91,7 +91,7 @@ namespace App.ExportFilters
         /// <summary>Not equal.</summary>
         public static RuleExpression bo(string fieldName, string fieldType, string value) { return Compare("Neq", fieldName, fieldType, value); }
         /// <summary>Contains.</summary>
-        public static RuleExpression Qs5LUZ(string fieldName, string fieldType, string value) { return Compare("Contains", fieldName, fieldType, value); }
+        public static RuleExpression Contains(string fieldName, string fieldType, string value) { return Compare("Contains", fieldName, fieldType, value); }
         /// <summary>Begins with.</summary>
         public static RuleExpression bs(string fieldName, string fieldType, string value) { return Compare("BeginsWith", fieldName, fieldType, value); }
         /// <summary>Is null.</summary>

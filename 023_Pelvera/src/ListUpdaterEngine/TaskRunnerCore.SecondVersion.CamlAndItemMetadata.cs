@@ -118,7 +118,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -173,7 +173,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -242,7 +242,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -293,7 +293,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -359,7 +359,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(compareOperator, a.y.anm()))
 				{
-					condition = a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue);
+					condition = a.qrUBcZ.Contains(fieldName, fieldType, fieldValue);
 				}
 				else if (string.Equals(compareOperator, a.y.ann()))
 				{

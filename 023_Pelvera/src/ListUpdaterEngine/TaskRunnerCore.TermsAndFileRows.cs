@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(condition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -418,7 +418,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -539,7 +539,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -606,7 +606,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aja()))
 				{
-					result = a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value);
+					result = a.qrUBcZ.Contains(webUrl, managedMetadataId, value);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.ajb()))
 				{

@@ -271,7 +271,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -291,7 +291,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
-                        // The StartsWith test only chooses bs or Qs5LUZ; in both branches the
+                        // The StartsWith test only chooses bs or Contains; in both branches the
                         // marker character is then removed from the value.
                         if (fieldValue.StartsWith(StringTable.ұ()))
                         {
@@ -307,7 +307,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -351,7 +351,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -385,7 +385,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -446,7 +446,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -480,7 +480,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -524,7 +524,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -558,7 +558,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -660,7 +660,7 @@ namespace App.ExportFilters {
                     {
                         fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                     }
-                    expression = RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue);
+                    expression = RuleExpression.Contains(fieldName, fieldType, fieldValue);
                 }
                 else if (string.Equals(operatorText, StringTable.а()))
                 {
@@ -680,7 +680,7 @@ namespace App.ExportFilters {
                 }
                 else if (string.Equals(operatorText, StringTable.ё()))
                 {
-                    // The StartsWith test chooses bs or Qs5LUZ, and the marker character is
+                    // The StartsWith test chooses bs or Contains, and the marker character is
                     // removed either way.
                     if (fieldValue.StartsWith(StringTable.ұ()))
                     {
@@ -696,7 +696,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        expression = RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue);
+                        expression = RuleExpression.Contains(fieldName, fieldType, fieldValue);
                     }
                 }
                 else if (string.Equals(operatorText, StringTable.и()))
