@@ -189,7 +189,7 @@ namespace ListUpdaterEngine
             gx = "";
             gy = "";
             aAgrYZ = "";
-            VVec4Z = "";
+            rowAction = "";
             u0tZSZ = "";
             G9UG9 = "";
             gz = ItemActionOptions.UpdateOrCreate;
@@ -427,12 +427,12 @@ namespace ListUpdaterEngine
                                 jp = "";
                             }
 
-                            // VVec4Z and G9UG9 are not reset for each row. When the column is
+                            // rowAction and G9UG9 are not reset for each row. When the column is
                             // missing or the option is off, the value from the previous row
                             // carries over.
                             if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(aAgrYZ) != -1)
                             {
-                                VVec4Z = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
+                                rowAction = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
                             }
                             if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(u0tZSZ) != -1)
                             {
@@ -453,34 +453,34 @@ namespace ListUpdaterEngine
                                 gn.FileOptions.VersionSuppressRequired = false;
                                 // An empty action cell leaves gz unchanged, so the row runs with
                                 // the previous row's action.
-                                if (!string.IsNullOrEmpty(VVec4Z))
+                                if (!string.IsNullOrEmpty(rowAction))
                                 {
-                                    if (string.Compare(VVec4Z, b.y.aqj(), true) == 0 || string.Compare(VVec4Z, b.y.aqk(), true) == 0 || string.Compare(VVec4Z, b.y.aql(), true) == 0)
+                                    if (string.Compare(rowAction, b.y.aqj(), true) == 0 || string.Compare(rowAction, b.y.aqk(), true) == 0 || string.Compare(rowAction, b.y.aql(), true) == 0)
                                     {
                                         gz = ItemActionOptions.Update;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqm(), true) == 0 || string.Compare(VVec4Z, b.y.aqn(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqm(), true) == 0 || string.Compare(rowAction, b.y.aqn(), true) == 0)
                                     {
                                         gz = ItemActionOptions.UpdateOrCreate;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqo(), true) == 0 || string.Compare(VVec4Z, b.y.aqp(), true) == 0 || string.Compare(VVec4Z, b.y.aqq(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqo(), true) == 0 || string.Compare(rowAction, b.y.aqp(), true) == 0 || string.Compare(rowAction, b.y.aqq(), true) == 0)
                                     {
                                         gz = ItemActionOptions.CreateNew;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqr(), true) == 0 || string.Compare(VVec4Z, b.y.aqs(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqr(), true) == 0 || string.Compare(rowAction, b.y.aqs(), true) == 0)
                                     {
                                         gz = ItemActionOptions.OverwriteItem;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqt(), true) == 0 || string.Compare(VVec4Z, b.y.aqu(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqt(), true) == 0 || string.Compare(rowAction, b.y.aqu(), true) == 0)
                                     {
                                         gz = ItemActionOptions.Update;
                                         gn.FileOptions.VersionSuppressRequired = true;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqv(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqv(), true) == 0)
                                     {
                                         gz = ItemActionOptions.Delete;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aoj(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aoj(), true) == 0)
                                     {
                                         gz = ItemActionOptions.DeleteAttachments;
                                     }
@@ -539,8 +539,8 @@ namespace ListUpdaterEngine
                     {
                         // This column is read without the IndexOf check used in metadata mode, so
                         // the update file must contain it.
-                        VVec4Z = (DBNull.Value.Equals(dr[b.y.aqz()]) ? "" : dr[b.y.aqz()].ToString());
-                        if (VVec4Z == b.y.aqv())
+                        rowAction = (DBNull.Value.Equals(dr[b.y.aqz()]) ? "" : dr[b.y.aqz()].ToString());
+                        if (rowAction == b.y.aqv())
                         {
                             // ZISES picks single-item Delete. When it is false, DeleteAll is used.
                             if (ZISES)

@@ -142,14 +142,14 @@ namespace ListUpdaterEngine
                                         fj = "";
                                     }
 
-                                    // When the action or attachment column is absent, VVec4Z or
+                                    // When the action or attachment column is absent, rowAction or
                                     // G9UG9 keeps whatever the previous row set, because neither
                                     // is reset for each row here.
                                     if (gl.Metadata.MixedActionOption)
                                     {
                                         if (row.Table.Columns.IndexOf(aAgrYZ) != -1)
                                         {
-                                            VVec4Z = (DBNull.Value.Equals(row[aAgrYZ])) ? "" : row[aAgrYZ].ToString();                                        
+                                            rowAction = (DBNull.Value.Equals(row[aAgrYZ])) ? "" : row[aAgrYZ].ToString();                                        
                                         }
                                     }
                                     
@@ -181,12 +181,12 @@ namespace ListUpdaterEngine
                                         gl.FileOptions.VersionSuppressRequired=false;
                                         // An empty action cell leaves gx as it was, so the row
                                         // runs with the previous row's action.
-                                        if (!string.IsNullOrEmpty(VVec4Z))
+                                        if (!string.IsNullOrEmpty(rowAction))
                                         {
                                         // The match ignores case, because the text is lowered
                                         // first. It is still exact otherwise, so extra spaces or
                                         // unknown wording fall to None.
-                                        switch (VVec4Z.ToLower())
+                                        switch (rowAction.ToLower())
                                         {    
                                             case "retag":
                                             case "retag selected (update tag)":
@@ -290,8 +290,8 @@ namespace ListUpdaterEngine
                                 // Modes ώ and Э take the action from a fixed "Action" column. The
                                 // match to "Delete" is case-sensitive. Any other value, empty
                                 // included, becomes UpdateAll.
-                                VVec4Z = (DBNull.Value.Equals(row["Action"])) ? "" : row["Action"].ToString();
-                                if (VVec4Z=="Delete" )
+                                rowAction = (DBNull.Value.Equals(row["Action"])) ? "" : row["Action"].ToString();
+                                if (rowAction=="Delete" )
                                 {
                                     // ZISES picks a single Delete over DeleteAll.
                                     if (ZISES)
