@@ -190,7 +190,7 @@ namespace ListUpdaterEngine
             gy = "";
             aAgrYZ = "";
             rowAction = "";
-            u0tZSZ = "";
+            attachmentColumn = "";
             G9UG9 = "";
             gz = ItemActionOptions.UpdateOrCreate;
             ha = FolderDeleteOption.None;
@@ -400,7 +400,7 @@ namespace ListUpdaterEngine
                         {
                             gw = gn.Metadata.ReferenceColumn;
                             aAgrYZ = gn.Metadata.ActionColumn;
-                            u0tZSZ = gn.Metadata.AttachmentColumn;
+                            attachmentColumn = gn.Metadata.AttachmentColumn;
                             // The Љ and Ј columns are optional. When a column is absent, its field
                             // keeps the empty value it was reset to above.
                             if (dr.Table.Columns.IndexOf(b.y.Љ()) != -1)
@@ -434,9 +434,9 @@ namespace ListUpdaterEngine
                             {
                                 rowAction = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
                             }
-                            if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(u0tZSZ) != -1)
+                            if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
                             {
-                                G9UG9 = (DBNull.Value.Equals(dr[u0tZSZ]) ? "" : dr[u0tZSZ].ToString());
+                                G9UG9 = (DBNull.Value.Equals(dr[attachmentColumn]) ? "" : dr[attachmentColumn].ToString());
                             }
                         }
                         catch (Exception error)

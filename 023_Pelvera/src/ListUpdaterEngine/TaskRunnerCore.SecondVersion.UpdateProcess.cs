@@ -111,7 +111,7 @@ namespace ListUpdaterEngine
                                 {
                                     gu = gl.Metadata.ReferenceColumn;
                                     aAgrYZ = gl.Metadata.ActionColumn;
-                                    u0tZSZ = gl.Metadata.AttachmentColumn;
+                                    attachmentColumn = gl.Metadata.AttachmentColumn;
 
                                     // Path and FileLoc are optional columns. A missing column or
                                     // DBNull gives an empty string, never null.
@@ -155,9 +155,9 @@ namespace ListUpdaterEngine
                                     
                                     if (gl.Metadata.AttachmentOption)
                                     {
-                                        if (row.Table.Columns.IndexOf(u0tZSZ) != -1)
+                                        if (row.Table.Columns.IndexOf(attachmentColumn) != -1)
                                         {
-                                            G9UG9 = (DBNull.Value.Equals(row[u0tZSZ])) ? "" : row[u0tZSZ].ToString();                                        
+                                            G9UG9 = (DBNull.Value.Equals(row[attachmentColumn])) ? "" : row[attachmentColumn].ToString();                                        
                                         }
                                     }
                                 }

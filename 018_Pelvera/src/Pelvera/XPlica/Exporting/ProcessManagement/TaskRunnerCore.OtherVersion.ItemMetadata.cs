@@ -338,10 +338,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             LzuhVZ = hq(LzuhVZ, lc(listItem, ref ey));
             ubryP = ubryP || LzuhVZ != string.Empty;
 
-            if (rows != null && rows.Length != 0 && !string.IsNullOrEmpty(u0tZSZ))
+            if (rows != null && rows.Length != 0 && !string.IsNullOrEmpty(attachmentColumn))
             {
                 // A DBNull cell becomes an empty string, which avoids a literal "null" text.
-                G9UG9 = System.DBNull.Value.Equals(gi[u0tZSZ]) ? "" : gi[u0tZSZ].ToString();
+                G9UG9 = System.DBNull.Value.Equals(gi[attachmentColumn]) ? "" : gi[attachmentColumn].ToString();
             }
 
             ld(listItem);
