@@ -603,13 +603,13 @@ namespace ListUpdaterEngine
                         // ku evaluates the u.ajf() template function against row fe and returns
                         // extra detail in TEThVZ, which this overload does not report.
                         string functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
-                        this.rZnm3Z(functionContentType, ContentTypeSource.Function);
-                        this.fd = this.dNslmZ(file, functionContentType);
+                        this.AddContentTypeSource(functionContentType, ContentTypeSource.Function);
+                        this.fd = this.ApplyContentType(file, functionContentType);
                         break;
 
                     case ContentTypeOptions.Specific:
-                        this.rZnm3Z(this.fl.Metadata.FileContentType, ContentTypeSource.Specific);
-                        this.fd = this.dNslmZ(file, this.fl.Metadata.FileContentType);
+                        this.AddContentTypeSource(this.fl.Metadata.FileContentType, ContentTypeSource.Specific);
+                        this.fd = this.ApplyContentType(file, this.fl.Metadata.FileContentType);
                         break;
 
                     case ContentTypeOptions.LookupRowColumnValue:
@@ -619,8 +619,8 @@ namespace ListUpdaterEngine
                             if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileContentType))
                             {
                                 lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
-                                this.rZnm3Z(lookupContentType, ContentTypeSource.LookupFile);
-                                this.fd = this.dNslmZ(file, lookupContentType);
+                                this.AddContentTypeSource(lookupContentType, ContentTypeSource.LookupFile);
+                                this.fd = this.ApplyContentType(file, lookupContentType);
                             }
                             else
                             {
@@ -650,8 +650,8 @@ namespace ListUpdaterEngine
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         string alternateContentType = this.dv.MetadataSettings.AlternateFileContentType;
-                        this.rZnm3Z(alternateContentType, ContentTypeSource.LookupFile);
-                        this.fd = this.dNslmZ(file, alternateContentType);
+                        this.AddContentTypeSource(alternateContentType, ContentTypeSource.LookupFile);
+                        this.fd = this.ApplyContentType(file, alternateContentType);
                         // When the alternate applies cleanly, fd is empty, so this adds the
                         // substitution note. When it also fails, only the alternate's error is
                         // kept.
@@ -695,16 +695,16 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.Specific:
-                            this.rZnm3Z(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
-                            this.fd = this.dNslmZ(item, this.fl.Metadata.FolderContentType, isFolder);
+                            this.AddContentTypeSource(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
+                            this.fd = this.ApplyContentType(item, this.fl.Metadata.FolderContentType, isFolder);
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
                             functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
-                            this.rZnm3Z(functionContentType, ContentTypeSource.Function);
-                            this.fd = this.dNslmZ(item, functionContentType, isFolder);
+                            this.AddContentTypeSource(functionContentType, ContentTypeSource.Function);
+                            this.fd = this.ApplyContentType(item, functionContentType, isFolder);
                             // Adds the template function's detail (TEThVZ) to the message using
-                            // the u.ajg() format. This also happens when dNslmZ succeeded.
+                            // the u.ajg() format. This also happens when ApplyContentType succeeded.
                             this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
                             break;
 
@@ -714,8 +714,8 @@ namespace ListUpdaterEngine
                                 if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
                                 {
                                     this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
-                                    this.rZnm3Z(this.fc, ContentTypeSource.LookupFile);
-                                    this.fd = this.dNslmZ(item, this.fc, isFolder);
+                                    this.AddContentTypeSource(this.fc, ContentTypeSource.LookupFile);
+                                    this.fd = this.ApplyContentType(item, this.fc, isFolder);
                                 }
                                 else
                                 {
@@ -736,8 +736,8 @@ namespace ListUpdaterEngine
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
                             string alternateContentType = this.dv.MetadataSettings.AlternateFolderContentType;
-                            this.rZnm3Z(alternateContentType, ContentTypeSource.LookupFile);
-                            this.fd = this.dNslmZ(item, alternateContentType, isFolder);
+                            this.AddContentTypeSource(alternateContentType, ContentTypeSource.LookupFile);
+                            this.fd = this.ApplyContentType(item, alternateContentType, isFolder);
                             if (string.IsNullOrEmpty(this.fd))
                             {
                                 this.fd = this.fd + u.ajj() + this.dv.MetadataSettings.AlternateFolderContentType + u.ajk();
@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    // The file branch does not call rZnm3Z before dNslmZ, unlike the folder
+                    // The file branch does not call AddContentTypeSource before ApplyContentType, unlike the folder
                     // branch, and it has no default case. An unknown option therefore leaves fd as
                     // it was.
                     switch (this.fl.Metadata.FileContentTypeOption)
@@ -766,11 +766,11 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.Specific:
-                            this.fd = this.dNslmZ(item, this.fl.Metadata.FileContentType, isFolder);
+                            this.fd = this.ApplyContentType(item, this.fl.Metadata.FileContentType, isFolder);
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
-                            this.fd = this.dNslmZ(item, this.ku(u.ajf(), this.fe, false, out this.TEThVZ), isFolder);
+                            this.fd = this.ApplyContentType(item, this.ku(u.ajf(), this.fe, false, out this.TEThVZ), isFolder);
                             this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
                             break;
 
@@ -780,7 +780,7 @@ namespace ListUpdaterEngine
                                 // There is no check that the column exists. A missing column
                                 // throws, and the exception is only logged.
                                 string lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
-                                this.fd = this.dNslmZ(item, lookupContentType, isFolder);
+                                this.fd = this.ApplyContentType(item, lookupContentType, isFolder);
                             }
                             else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                             {
@@ -797,8 +797,8 @@ namespace ListUpdaterEngine
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
                             string alternateContentType = this.dv.MetadataSettings.AlternateFileContentType;
-                            this.rZnm3Z(alternateContentType, ContentTypeSource.LookupFile);
-                            this.fd = this.dNslmZ(item, alternateContentType, isFolder);
+                            this.AddContentTypeSource(alternateContentType, ContentTypeSource.LookupFile);
+                            this.fd = this.ApplyContentType(item, alternateContentType, isFolder);
                             if (string.IsNullOrEmpty(this.fd))
                             {
                                 this.fd = this.fd + u.ajj() + this.dv.MetadataSettings.AlternateFileContentType + u.ajk();
@@ -836,14 +836,14 @@ namespace ListUpdaterEngine
                         break;
 
                     case ContentTypeOptions.Specific:
-                        this.rZnm3Z(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
-                        this.fd = this.dNslmZ(folder, this.fl.Metadata.FolderContentType);
+                        this.AddContentTypeSource(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
+                        this.fd = this.ApplyContentType(folder, this.fl.Metadata.FolderContentType);
                         break;
 
                     case ContentTypeOptions.UseTemplateProperty:
                         functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
-                        this.rZnm3Z(functionContentType, ContentTypeSource.Function);
-                        this.fd = this.dNslmZ(folder, functionContentType);
+                        this.AddContentTypeSource(functionContentType, ContentTypeSource.Function);
+                        this.fd = this.ApplyContentType(folder, functionContentType);
                         this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
                         break;
 
@@ -853,8 +853,8 @@ namespace ListUpdaterEngine
                             if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
                             {
                                 this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
-                                this.rZnm3Z(this.fc, ContentTypeSource.LookupFile);
-                                this.fd = this.dNslmZ(folder, this.fc);
+                                this.AddContentTypeSource(this.fc, ContentTypeSource.LookupFile);
+                                this.fd = this.ApplyContentType(folder, this.fc);
                             }
                             else
                             {
@@ -876,8 +876,8 @@ namespace ListUpdaterEngine
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         string alternateContentType = this.dv.MetadataSettings.AlternateFolderContentType;
-                        this.rZnm3Z(alternateContentType, ContentTypeSource.Specific);
-                        this.fd = this.dNslmZ(folder, alternateContentType);
+                        this.AddContentTypeSource(alternateContentType, ContentTypeSource.Specific);
+                        this.fd = this.ApplyContentType(folder, alternateContentType);
                         if (string.IsNullOrEmpty(this.fd))
                         {
                             this.fd = this.fd + u.ajj() + this.dv.MetadataSettings.AlternateFolderContentType + u.ajk();

@@ -310,7 +310,7 @@ namespace ListUpdaterEngine
 			return string.Empty;
 		}
 
-		private string dNslmZ(ListItemData item, string contentTypeName)
+		private string ApplyContentType(ListItemData item, string contentTypeName)
 		{
 			string message = "";
 			string fieldValue = "", fieldText = "";
@@ -502,7 +502,7 @@ namespace ListUpdaterEngine
 			}
 		}
 
-		private void rZnm3Z(string contentTypeKey, ContentTypeSource source)
+		private void AddContentTypeSource(string contentTypeKey, ContentTypeSource source)
 		{
 			if (!gs.zDm7vZ.ContainsKey(contentTypeKey))
 			{

@@ -435,12 +435,12 @@ namespace ListUpdaterEngine
                             }
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Specific:
-                            this.rZnm3Z(this.gl.Metadata.FolderContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Specific);
+                            this.AddContentTypeSource(this.gl.Metadata.FolderContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Specific);
                             this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FolderContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
                             contentTypeName = this.jy(this.gl.Metadata.FolderContentType, this.en, out this.TEThVZ);
-                            this.rZnm3Z(contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
+                            this.AddContentTypeSource(contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
                             this.el = this.ApplyContentType(itemUpdate, contentTypeName, isFolder);
                             // For the Function option, the message is formatted together with the
                             // function's extra output TEThVZ. As a result el is non-empty even
@@ -453,7 +453,7 @@ namespace ListUpdaterEngine
                                 if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentType))
                                 {
                                     this.ek = this.en[this.gl.Metadata.FolderContentType].ToString();
-                                    this.rZnm3Z(this.ek, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
+                                    this.AddContentTypeSource(this.ek, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
                                     this.el = this.ApplyContentType(itemUpdate, this.ek, isFolder);
                                 }
                                 else
@@ -477,7 +477,7 @@ namespace ListUpdaterEngine
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFolderContentType, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
                             string alternateContentType = this.cz.MetadataSettings.AlternateFolderContentType;
-                            this.rZnm3Z(alternateContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
+                            this.AddContentTypeSource(alternateContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
                             this.el = this.ApplyContentType(itemUpdate, alternateContentType, isFolder);
                             if (string.IsNullOrEmpty(this.el))
                             {
@@ -545,7 +545,7 @@ namespace ListUpdaterEngine
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileContentType, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
                             string alternateContentType = this.cz.MetadataSettings.AlternateFileContentType;
-                            this.rZnm3Z(alternateContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
+                            this.AddContentTypeSource(alternateContentType, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
                             this.el = this.ApplyContentType(itemUpdate, alternateContentType, isFolder);
                             if (string.IsNullOrEmpty(this.el))
                             {
