@@ -649,9 +649,9 @@ namespace DocumentImport
 			SaveStateRow();
 			
 			// The logs are opened only after the state has been reset and saved.
-			cTivtZ(vnGfXZ);
-			StartDetailLog(vnGfXZ);
-			StartWarningLog(vnGfXZ);
+			cTivtZ(taskLogFolder);
+			StartDetailLog(taskLogFolder);
+			StartWarningLog(taskLogFolder);
 			
 			return true;
 		}

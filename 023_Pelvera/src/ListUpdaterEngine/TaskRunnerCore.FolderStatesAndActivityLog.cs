@@ -650,12 +650,12 @@ namespace ListUpdaterEngine
             {
                 // activityLogPath is joined to the subpath by plain string concatenation, so it
                 // must already end with a path separator if the subpath does not begin with one.
-                this.vnGfXZ = activityLogPath + Pelvera.DocKIT.CollectorRuntimes.ErrorLogPath;
+                this.taskLogFolder = activityLogPath + Pelvera.DocKIT.CollectorRuntimes.ErrorLogPath;
                 // ft is set here but is not used anywhere else in this method.
                 ft =activityLogPath + Pelvera.DocKIT.CollectorRuntimes.TaskLogPath;
-                if (!System.IO.Directory.Exists(this.vnGfXZ))
+                if (!System.IO.Directory.Exists(this.taskLogFolder))
                 {
-                    System.IO.Directory.CreateDirectory(this.vnGfXZ);
+                    System.IO.Directory.CreateDirectory(this.taskLogFolder);
                 }
 
                 // An empty JetTextDelimiter falls back to a tab; the writers below repeat the same
@@ -668,7 +668,7 @@ namespace ListUpdaterEngine
                 
                 // append is false, so each call overwrites any existing log from an earlier run.
                 // Files are written as UTF-16 (Encoding.Unicode).
-                iw = new System.IO.StreamWriter(this.vnGfXZ + "TaskLog.txt", false, System.Text.Encoding.Unicode);
+                iw = new System.IO.StreamWriter(this.taskLogFolder + "TaskLog.txt", false, System.Text.Encoding.Unicode);
                 // The header column order must match the order of values written by WriteData and
                 // WriteError.
                 iw.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ChronologicalSequenceNo)
@@ -682,7 +682,7 @@ namespace ListUpdaterEngine
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.AttemptNo)
                     );
                 iw.Flush();
-                ix = new System.IO.StreamWriter(this.vnGfXZ + "ErrorLog.txt", false, System.Text.Encoding.Unicode);
+                ix = new System.IO.StreamWriter(this.taskLogFolder + "ErrorLog.txt", false, System.Text.Encoding.Unicode);
                 ix.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ChronologicalSequenceNo)
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.Task)
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.DateTimeStamp)
@@ -694,7 +694,7 @@ namespace ListUpdaterEngine
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.AttemptNo)
                     );
                 ix.Flush();
-                iy = new System.IO.StreamWriter(this.vnGfXZ + "Dlm.txt", false, System.Text.Encoding.Unicode);
+                iy = new System.IO.StreamWriter(this.taskLogFolder + "Dlm.txt", false, System.Text.Encoding.Unicode);
                 // Dlm.txt gets no header now because its columns depend on the first DataRow;
                 // WriteDlm writes the header while ja is true.
                 this.ja = true; // header of dlm.txt is written with the first record

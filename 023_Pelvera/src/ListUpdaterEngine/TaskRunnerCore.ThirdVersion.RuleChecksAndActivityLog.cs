@@ -375,12 +375,12 @@ namespace ListUpdaterEngine
             {
                 // The folder path and the dn path are both built from the given log path by
                 // appending fixed suffixes.
-                vnGfXZ = activityLogPath + u.wv();
+                taskLogFolder = activityLogPath + u.wv();
                 dn = activityLogPath + u.ww();
                 
-                if (!Directory.Exists(vnGfXZ))
+                if (!Directory.Exists(taskLogFolder))
                 {
-                    Directory.CreateDirectory(vnGfXZ);
+                    Directory.CreateDirectory(taskLogFolder);
                 }
 
                 string delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
@@ -393,19 +393,19 @@ namespace ListUpdaterEngine
 
                 // The file is overwritten, not appended, and written as UTF-16. The header has
                 // eight columns, in the same order as the values written in ZmeCY and YvqDpZ.
-                gj = new StreamWriter(vnGfXZ + u.wx(), false, Encoding.Unicode);
+                gj = new StreamWriter(taskLogFolder + u.wx(), false, Encoding.Unicode);
                 gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
                             + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
                 gj.Flush();
 
-                gk = new StreamWriter(vnGfXZ + u.xd(), false, Encoding.Unicode);
+                gk = new StreamWriter(taskLogFolder + u.xd(), false, Encoding.Unicode);
                 gk.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
                                + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
                 gk.Flush();
 
                 // The problematic items file gets no header here. Its header depends on the row's
                 // columns and is written by lq on the first row.
-                gl = new StreamWriter(vnGfXZ + u.xe(), false, Encoding.Unicode);
+                gl = new StreamWriter(taskLogFolder + u.xe(), false, Encoding.Unicode);
                 
                 // This marks that the problematic file header is still pending.
                 gn = true;

@@ -877,9 +877,9 @@ namespace Pelvera.SPListX.Exporting
             __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f encObj = null;
             try
             {
-                if (!Directory.Exists(vnGfXZ))
+                if (!Directory.Exists(taskLogFolder))
                 {
-                    Directory.CreateDirectory(vnGfXZ);
+                    Directory.CreateDirectory(taskLogFolder);
                 }
                 encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
                 string delimitChar = encObj.__n7ad174279e48c03a8958ff8e();
@@ -889,7 +889,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 // FileMode.CreateNew throws if the file already exists. The error is logged and no
                 // statistics are written.
-                using (FileStream fileStream = new FileStream(vnGfXZ + bg.atj(), FileMode.CreateNew, FileAccess.Write))
+                using (FileStream fileStream = new FileStream(taskLogFolder + bg.atj(), FileMode.CreateNew, FileAccess.Write))
                 {
                     using (StreamWriter sw = new StreamWriter(fileStream, System.Text.Encoding.Unicode))
                     {
