@@ -565,7 +565,7 @@ namespace DocumentImport
 			dj = Resources.ResourceStrings.Щ();
 			dk = Resources.ResourceStrings.Щ();
 			dl = string.Empty;
-			Lg3ShZ = string.Empty;
+			modifiedByAccount = string.Empty;
 			dm = string.Empty;
 			dn = string.Empty;
 			dp = "";

@@ -231,7 +231,7 @@ namespace ListUpdaterEngine
                         }
                     }
                 }
-                // Modified By repeats the Created By flow using Lg3ShZ and ez. It also accepts
+                // Modified By repeats the Created By flow using modifiedByAccount and ez. It also accepts
                 // IncludeRunasAccount, which takes its login from the folder itself.
                 if (this.fl.Metadata.ImportFolderModifiedBy)
                 {
@@ -243,15 +243,15 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FolderModifiedByOptions)
                     {
                         case SystemUserUpdateOptions.UseNull:
-                            this.Lg3ShZ = "";
+                            this.modifiedByAccount = "";
                             break;
                         case SystemUserUpdateOptions.Specific:
-                            this.Lg3ShZ = this.fl.Metadata.FolderModifiedBy;
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.Lg3ShZ, UserIDQueryType.LoginName);
+                            this.modifiedByAccount = this.fl.Metadata.FolderModifiedBy;
+                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.Lg3ShZ);
+                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -260,29 +260,29 @@ namespace ListUpdaterEngine
                             {
                                 if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderModifiedBy))
                                 {
-                                    this.Lg3ShZ = this.fe[this.fl.Metadata.FolderModifiedBy].ToString();
+                                    this.modifiedByAccount = this.fe[this.fl.Metadata.FolderModifiedBy].ToString();
                                 }
                                 else
                                 {
                                     errorMessage = u.aaq() + this.fl.Metadata.FolderModifiedBy + u.aar();
                                 }
-                                this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.Lg3ShZ, UserIDQueryType.LoginName);
+                                this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ez);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.Lg3ShZ);
+                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
                                     break;
                                 }
                                 break;
                             }
                             break;
                         case SystemUserUpdateOptions.IncludeRunasAccount:
-                            this.Lg3ShZ = folder.__n8656618e6938e81df7f94dcc();
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.Lg3ShZ, UserIDQueryType.LoginName);
+                            this.modifiedByAccount = folder.__n8656618e6938e81df7f94dcc();
+                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.Lg3ShZ);
+                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -290,7 +290,7 @@ namespace ListUpdaterEngine
                             errorMessage = u.ajw() + this.fl.Metadata.FolderModifiedByOptions.ToString() + u.akd();
                             break;
                     }
-                    sourceUser = this.Lg3ShZ;
+                    sourceUser = this.modifiedByAccount;
                     if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this.ZLQ3L != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))

@@ -233,7 +233,7 @@ namespace ListUpdaterEngine
             ii = b.y.acc();
             ij = b.y.acc();
             ik = string.Empty;
-            Lg3ShZ = string.Empty;
+            modifiedByAccount = string.Empty;
             il = string.Empty;
             im = string.Empty;
             io = string.Empty;

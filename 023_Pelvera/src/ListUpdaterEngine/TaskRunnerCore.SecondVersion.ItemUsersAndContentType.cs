@@ -732,7 +732,7 @@ namespace ListUpdaterEngine
             this.ee = a.y.afd();
             this.eg = string.Empty;
             this.ef = a.y.afd();
-            Lg3ShZ = string.Empty;
+            modifiedByAccount = string.Empty;
             this.LzuhVZ = "";
             this.el = "";
             this.en = null;

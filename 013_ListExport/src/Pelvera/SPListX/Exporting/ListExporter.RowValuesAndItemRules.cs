@@ -753,7 +753,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         pXiaR(folder);
                         var error = string.Empty;
-                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, Lg3ShZ, gu, AXP7rZ, qnBPAZ, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, modifiedByAccount, gu, AXP7rZ, qnBPAZ, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                         ns(folder);
                         MetadataRuleValidationResult result = nt(out error, hf, hk);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.FolderRuleSettings.ExportIfRuleSatisfied)

@@ -214,7 +214,7 @@ namespace Pelvera.SPListX.Exporting
             KUZEz = DateTime.Now;
             hi = DateTime.Now;
             hj = string.Empty;
-            Lg3ShZ = string.Empty;
+            modifiedByAccount = string.Empty;
             hk = string.Empty;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
