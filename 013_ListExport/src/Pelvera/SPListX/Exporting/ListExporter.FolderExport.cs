@@ -450,7 +450,7 @@ namespace Pelvera.SPListX.Exporting {
             System.Func<string> permissionReader = null;
             ListExporter.be closure = new ListExporter.be();
             closure.IKGNs = folder;
-            closure.qZeRRZ = this;
+            closure.parentExporter = this;
             exportAsItem = false;
             permissionTask = null;
             try {

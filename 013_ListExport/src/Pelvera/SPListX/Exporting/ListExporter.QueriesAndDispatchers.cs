@@ -878,7 +878,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The list stored on the runner reached through zr is the one that is passed, not
                 // a local copy.
-                zr.qZeRRZ.nbI6w(zr.qZeRRZ.drDtpZ, y55asZ);
+                zr.parentExporter.nbI6w(zr.parentExporter.drDtpZ, metadataFileName);
             }
         }
 
@@ -886,7 +886,7 @@ namespace Pelvera.SPListX.Exporting
         {
             public void zt()
             {
-                qZeRRZ.nbI6w(qZeRRZ.drDtpZ, y55asZ);
+                parentExporter.nbI6w(parentExporter.drDtpZ, metadataFileName);
             }
         }
 
@@ -896,9 +896,9 @@ namespace Pelvera.SPListX.Exporting
             {
                 // jh is cleared before every qb call, so text from an earlier call does not carry
                 // over.
-                qZeRRZ.jh = string.Empty;
+                parentExporter.jh = string.Empty;
 
-                return qZeRRZ.qb(qZeRRZ.drDtpZ, zu.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.drDtpZ, zu.__n75d6f53eed260574c386292f().ToString());
             }
         }
 
@@ -906,9 +906,9 @@ namespace Pelvera.SPListX.Exporting
         {
             public string PvBhxZ()
             {
-                qZeRRZ.jh = string.Empty;
+                parentExporter.jh = string.Empty;
 
-                return qZeRRZ.qb(qZeRRZ.drDtpZ, zw.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.drDtpZ, zw.__n75d6f53eed260574c386292f().ToString());
             }
         }
 
@@ -941,12 +941,12 @@ namespace Pelvera.SPListX.Exporting
         {
             public string KZhQ4Z()
             {
-                qZeRRZ.jh = string.Empty;
+                parentExporter.jh = string.Empty;
 
                 // The value comes from the row's column named by bg.aac(). ToString throws if that
                 // entry is null.
-                return qZeRRZ.qb(
-                    qZeRRZ.drDtpZ,
+                return parentExporter.qb(
+                    parentExporter.drDtpZ,
                     IKGNs.__n90d944290d5a871ef9c998ce()[bg.aac()].ToString()
                 );
             }

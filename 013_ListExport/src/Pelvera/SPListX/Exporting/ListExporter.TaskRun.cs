@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
         private void LogMetadata(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 eListManager, System.Guid ViewId)
         {
             ai viewScope = new ai();
-            viewScope.qZeRRZ = this;
+            viewScope.parentExporter = this;
             viewScope.Bmtde = null;
             List<MetadataColumn> availableColumnsList = new List<MetadataColumn>();
             ListViewInformation listViewInformation = new ListViewInformation();
@@ -767,17 +767,17 @@ namespace Pelvera.SPListX.Exporting
                                         A8vZiZ = new imJFq((IMetadataTracker)this); else A8vZiZ = new Mou8UZ(this); break;
                                 case MetadataOptions.MetadataFileType.XML: A8vZiZ = new NaK7n((IMetadataTracker)this); break;
                             }
-                            fileScope.y55asZ = string.Empty;
+                            fileScope.metadataFileName = string.Empty;
                             if (!String.IsNullOrEmpty(viewScope.Bmtde))
-                                fileScope.y55asZ = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f(), kb(viewScope.Bmtde));
+                                fileScope.metadataFileName = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f(), kb(viewScope.Bmtde));
                             else
-                                fileScope.y55asZ = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f());
+                                fileScope.metadataFileName = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f());
 
                             // The timestamp is added to the name before the existence check below.
                             // This means a timestamped name usually points to a new file rather
                             // than an existing one to append to.
                             if (fz.Metadata.TagTimeStampMetadataFile)
-                                fileScope.y55asZ = String.Format(b.ar.aeu(), fileScope.y55asZ, System.DateTime.Now.ToString(b.ar.adx()));
+                                fileScope.metadataFileName = String.Format(b.ar.aeu(), fileScope.metadataFileName, System.DateTime.Now.ToString(b.ar.adx()));
 
                             if (ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile &&
                                 fz.PermissionOptions.ExportPermission)
@@ -793,25 +793,25 @@ namespace Pelvera.SPListX.Exporting
 
                             }
 
-                            string metadataFileNameWithPath = string.Format(b.ar.agm(), fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, fz.Metadata.MetadataFileFormat);
+                            string metadataFileNameWithPath = string.Format(b.ar.agm(), fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, fz.Metadata.MetadataFileFormat);
                             // Append is used only when the option is set and the file already
                             // exists. Otherwise CreateNew is used, which throws if the file
                             // appeared in the meantime; that exception is caught below and its
                             // message is stored in gl.
                             if (fz.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFileNameWithPath))
                             {
-                                A8vZiZ.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
+                                A8vZiZ.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
                                 ke(eListManager);
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
-                                    d xmlMgr = new d(br3p0Z.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
+                                    d xmlMgr = new d(br3p0Z.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
                                     xmlMgr.vLxPR();
                                     xmlMgr.wTKg1();
                                 }
                             }
                             else
                             {
-                                A8vZiZ.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
+                                A8vZiZ.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
                                 A8vZiZ.azn = 1;
                                 OpPMz = 1;
                                 ke(eListManager);
@@ -829,10 +829,10 @@ namespace Pelvera.SPListX.Exporting
                                         metadataFileTitle = metadataFileTitle.Remove(indexOfExtension);
                                     }
                                 }
-                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, fileScope.y55asZ, ViewId, metadataFileTitle);
+                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
-                                    d xmlMgr = new d(br3p0Z.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
+                                    d xmlMgr = new d(br3p0Z.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
                                     xmlMgr.vLxPR();
                                     xmlMgr.wTKg1();
                                 }
