@@ -185,7 +185,7 @@ namespace a
                                         {
                                             result = false;
                                             bWxRE = -10;
-                                            XdTeeZ = sourceItem.Title;
+                                            objectName = sourceItem.Title;
                                             ew = bo.chk();
 
                                             oJu9V();
@@ -197,7 +197,7 @@ namespace a
                                     {
                                         result = false;
                                         bWxRE = 2;
-                                        XdTeeZ = sourceItem.Title;
+                                        objectName = sourceItem.Title;
                                         ZV65k = jw.Title;
                                         ew = bo.chl();
                                         xmw2z = "";
@@ -387,7 +387,7 @@ namespace a
                                         er = areaWeb.Url;
                                         eu = "";
                                         bWxRE = -800;
-                                        XdTeeZ = areaWeb.Title;
+                                        objectName = areaWeb.Title;
                                         ZV65k = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
@@ -422,7 +422,7 @@ namespace a
                                         er = subWeb.Url;
                                         eu = "";
                                         bWxRE = -800;
-                                        XdTeeZ = subWeb.Title;
+                                        objectName = subWeb.Title;
                                         ZV65k = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
@@ -476,7 +476,7 @@ namespace a
                                 er = subArea.AreaUrl;
                                 eu = "";
                                 bWxRE = -800;
-                                XdTeeZ = subArea.AreaName;
+                                objectName = subArea.AreaName;
                                 ZV65k = "";
                                 ew = bo.cha() + subArea.AreaName + bo.chb();
 
@@ -885,7 +885,7 @@ namespace a
                             ep = bo.cgf();
                             XPmaEZ = sourceItem.AbsoluteUrl;
                             er = sourceItem.ParentFolder.AbsoluteUrl;
-                            XdTeeZ = rw(sourceItem);
+                            objectName = rw(sourceItem);
                             et = targetFolder.AbsoluteUrl;
                             eu = targetFolder.ParentFolder.AbsoluteUrl;
 

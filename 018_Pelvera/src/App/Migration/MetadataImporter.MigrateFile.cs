@@ -361,13 +361,13 @@ namespace App.Migration
                                 {
                                     XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
                                     dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
-                                    XdTeeZ = listItem.zer9I().RpBinZ();
+                                    objectName = listItem.zer9I().RpBinZ();
                                 }
                                 else
                                 {
                                     XPmaEZ = documentFile.__na125081a0ea7a5c88b26f709();
                                     dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
-                                    XdTeeZ = documentFile.RpBinZ();
+                                    objectName = documentFile.RpBinZ();
                                 }
 
                                 oJu9V();
@@ -383,13 +383,13 @@ namespace App.Migration
                                 {
                                     XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
                                     dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
-                                    XdTeeZ = listItem.zer9I().RpBinZ();
+                                    objectName = listItem.zer9I().RpBinZ();
                                 }
                                 else
                                 {
                                     XPmaEZ = documentFile.__na125081a0ea7a5c88b26f709();
                                     dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
-                                    XdTeeZ = documentFile.RpBinZ();
+                                    objectName = documentFile.RpBinZ();
                                 }
 
                                 oJu9V();
@@ -645,10 +645,10 @@ namespace App.Migration
                         {
                             ZV65k = targetFile.RpBinZ();
                             if ((object)documentFile != null)
-                                XdTeeZ = documentFile.RpBinZ();
+                                objectName = documentFile.RpBinZ();
 
                             PendingOperation pending =
-                                new PendingOperation(ea, XdTeeZ, ZV65k, eh, defaultApprovalState, eg, kc,
+                                new PendingOperation(ea, objectName, ZV65k, eh, defaultApprovalState, eg, kc,
                                 xmw2z, tZAXpZ);
                             Kw9uNZ.Add(pending);
                             kc = string.Empty;
@@ -657,7 +657,7 @@ namespace App.Migration
                         foreach (PendingOperation operation in Kw9uNZ)
                         {
                             ea = operation.YL42p;
-                            XdTeeZ = operation.dym;
+                            objectName = operation.dym;
                             ZV65k = operation.FIvFQ;
                             eh = operation.dyn;
                             defaultApprovalState = operation.u1wCR;
@@ -694,7 +694,7 @@ namespace App.Migration
                         && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         PendingOperation pendingOperation =
-                            new PendingOperation(ea, XdTeeZ, ZV65k, eh, defaultApprovalState, eg, kc,
+                            new PendingOperation(ea, objectName, ZV65k, eh, defaultApprovalState, eg, kc,
                             xmw2z, tZAXpZ);
                         Kw9uNZ.Add(pendingOperation);
                         kc = string.Empty;
