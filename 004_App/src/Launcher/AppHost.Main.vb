@@ -6,7 +6,7 @@ Namespace Launcher
     Partial Friend Class AppHost
 
         ''' <summary>The helper's error log writer, created in InitializeLogFiles.</summary>
-        Private DUpVVZ As IErrorLogWriter
+        Private errorLogWriter As IErrorLogWriter
 
         <STAThread()> _
         Friend Shared Sub Main(ByVal args As String())

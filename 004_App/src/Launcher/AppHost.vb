@@ -47,7 +47,7 @@ Namespace Launcher
             End If
 
             ' Logging must be configured before the proxy and host steps, because their catch
-            ' blocks write through DUpVVZ.
+            ' blocks write through errorLogWriter.
             If Me.InitializeLogFiles() = False Then
                 e.Cancel = True
                 Exit Sub
@@ -76,11 +76,11 @@ Namespace Launcher
                     Me.Host = New App.SiteActivity.ServiceHostController
                     Me.Host.Start()
                 Catch ex As Exception
-                    DUpVVZ.WriteToLog(ResourceTable.Ώ(), ResourceTable.ΐ(), ex.Message)
+                    errorLogWriter.WriteToLog(ResourceTable.Ώ(), ResourceTable.ΐ(), ex.Message)
                     System.Net.WebRequest.DefaultWebProxy.Credentials = System.Net.CredentialCache.DefaultNetworkCredentials
                 End Try
             Catch ex As Exception
-                DUpVVZ.WriteToLog(ResourceTable.Ώ(), ResourceTable.Α(), ex.Message)
+                errorLogWriter.WriteToLog(ResourceTable.Ώ(), ResourceTable.Α(), ex.Message)
             End Try
 
 
@@ -125,15 +125,15 @@ Namespace Launcher
             Dim blnIsSucceeded As Boolean = False
             Try
 
-                DUpVVZ = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
+                errorLogWriter = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
 
-                DUpVVZ.ProductName = Pelvera.Windows.Application.Usage.Product.ShortName
-                DUpVVZ.ProductLongName = Pelvera.Windows.Application.Usage.Product.FullName
-                DUpVVZ.ProductVersion = Pelvera.Windows.Application.Usage.Product.Version
+                errorLogWriter.ProductName = Pelvera.Windows.Application.Usage.Product.ShortName
+                errorLogWriter.ProductLongName = Pelvera.Windows.Application.Usage.Product.FullName
+                errorLogWriter.ProductVersion = Pelvera.Windows.Application.Usage.Product.Version
 
-                DUpVVZ.GatewaySignalName = ResourceTable.Ί()
-                DUpVVZ.EnableSignaling = True
-                DUpVVZ.ErrorLogPath = WebSsoOptionFileAccessLayer.GetLogDirectory
+                errorLogWriter.GatewaySignalName = ResourceTable.Ί()
+                errorLogWriter.EnableSignaling = True
+                errorLogWriter.ErrorLogPath = WebSsoOptionFileAccessLayer.GetLogDirectory
                 blnIsSucceeded = True
             Catch ex As Exception
                 blnIsSucceeded = False
@@ -160,7 +160,7 @@ Namespace Launcher
                     Host = Nothing
                 End If
 
-                ErrorLog.CloseErrorLogWriter(DUpVVZ)
+                ErrorLog.CloseErrorLogWriter(errorLogWriter)
             Catch ex As Exception
 
             End Try
