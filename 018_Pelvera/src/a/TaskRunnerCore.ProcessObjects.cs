@@ -602,7 +602,7 @@ namespace a
                                             fb = bo.axa();
                                             ey = DateTime.Now;
 
-                                            R1ukvZ = false;
+                                            isMajorVersion = false;
                                             gv = false;
                                             report = false;
                                             SInaxZ = false;
@@ -693,7 +693,7 @@ namespace a
                             fb = bo.axa();
                             ey = DateTime.Now;
 
-                            R1ukvZ = false;
+                            isMajorVersion = false;
                             gv = false;
                             report = false;
                             fa = sourceFile.Version.ToString();
@@ -940,7 +940,7 @@ namespace a
 
                                             ey = DateTime.Now;
 
-                                            R1ukvZ = false;
+                                            isMajorVersion = false;
                                             gv = false;
                                             report = false;
 
@@ -1012,7 +1012,7 @@ namespace a
                             fb = bo.axa();
                             ey = DateTime.Now;
 
-                            R1ukvZ = false;
+                            isMajorVersion = false;
                             gv = false;
                             report = false;
                             fa = sourceItem.Version.ToString();

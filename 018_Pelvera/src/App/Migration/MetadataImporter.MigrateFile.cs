@@ -51,8 +51,8 @@ namespace App.Migration
                         // A minor part of zero marks a major version, for example 3.0. The flag
                         // feeds SInaxZ and the version-matching rules in the PrependOrAppend
                         // branch.
-                        R1ukvZ = documentFile.__nb51a80b70327edd44be69cbd().Minor == 0;
-                        SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && R1ukvZ;
+                        isMajorVersion = documentFile.__nb51a80b70327edd44be69cbd().Minor == 0;
+                        SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
                         itemSize = ve(documentFile.__naca6d4e37debfe7d592652fd());
                         wPSmDZ = documentFile.__naca6d4e37debfe7d592652fd();
                         itemStatus = documentFile.__n53024a1aa48d930a7d22293a();
@@ -98,8 +98,8 @@ namespace App.Migration
                         existingVersionLabel = sn(sourceUrl);
                         dw = Strings.cmd() + listItem.__n75d6f53eed260574c386292f().ToString() + Strings.cil();
                         eh = listItem.__n75d6f53eed260574c386292f().ToString();
-                        R1ukvZ = listItem.__n75d6f53eed260574c386292f().Minor == 0;
-                        SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && R1ukvZ;
+                        isMajorVersion = listItem.__n75d6f53eed260574c386292f().Minor == 0;
+                        SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
                         itemSize = ve(listItem.__naca6d4e37debfe7d592652fd());
                         wPSmDZ = listItem.__naca6d4e37debfe7d592652fd();
                         itemStatus = listItem.__n53024a1aa48d930a7d22293a();
@@ -217,12 +217,12 @@ namespace App.Migration
                     {
                         // The first version of the history decides the new name. That is 1.0 when
                         // minor versions are off, or x.1 when they are on.
-                        if (R1ukvZ && listItem.__n75d6f53eed260574c386292f().Major == 1)
+                        if (isMajorVersion && listItem.__n75d6f53eed260574c386292f().Major == 1)
                         {
                             targetFile = cIeY8Z(targetFile, exportItem);
                             km = targetFile.RpBinZ();
                         }
-                        else if (!R1ukvZ && listItem.__n75d6f53eed260574c386292f().Minor == 1)
+                        else if (!isMajorVersion && listItem.__n75d6f53eed260574c386292f().Minor == 1)
                         {
                             targetFile = cIeY8Z(targetFile, exportItem);
                             km = targetFile.RpBinZ();
@@ -233,12 +233,12 @@ namespace App.Migration
                         {
                             // For ranged exports the version equal to VersionStartRange opens the
                             // new name instead of version 1.
-                            if (R1ukvZ && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
+                            if (isMajorVersion && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
                             {
                                 targetFile = cIeY8Z(targetFile, exportItem);
                                 km = targetFile.RpBinZ();
                             }
-                            else if (!R1ukvZ && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
+                            else if (!isMajorVersion && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
                             {
                                 targetFile = cIeY8Z(targetFile, exportItem);
                                 km = targetFile.RpBinZ();
