@@ -72,7 +72,7 @@ namespace ListUpdaterEngine
 				if (hi && it != null)
 				{
 					string value = string.Empty;
-					value = PZzPXZ(e, it, out hh);
+					value = ApplyLookupRow(e, it, out hh);
 					LzuhVZ = lf(LzuhVZ, value);
 					ubryP = (ubryP || LzuhVZ != string.Empty);
 				}

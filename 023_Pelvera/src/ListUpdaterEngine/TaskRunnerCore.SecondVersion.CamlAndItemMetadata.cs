@@ -547,7 +547,7 @@ namespace ListUpdaterEngine
 				}
 				if (this.de && this.en != null)
 				{
-					metadataResult = this.PZzPXZ(item, this.en, out this.dd, false);
+					metadataResult = this.ApplyLookupRow(item, this.en, out this.dd, false);
 					this.LzuhVZ = this.jv(this.LzuhVZ, metadataResult);
 					// ubryP is OR-ed rather than assigned, so an earlier message is never cleared
 					// by a later step that adds nothing.

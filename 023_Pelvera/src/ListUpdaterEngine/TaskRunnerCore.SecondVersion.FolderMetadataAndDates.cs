@@ -81,7 +81,7 @@ namespace ListUpdaterEngine
                 // to LzuhVZ, and a non-empty LzuhVZ marks the item as having warnings.
                 if (((this.de 
                             && (this.en != null)))) {
-                    rowMessage = PZzPXZ(e, this.en, out this.dd);
+                    rowMessage = ApplyLookupRow(e, this.en, out this.dd);
                     this.LzuhVZ = jv(this.LzuhVZ, rowMessage);
                     this.ubryP = ((this.ubryP 
                                 || (this.LzuhVZ != string.Empty)));

@@ -804,7 +804,7 @@ namespace ListUpdaterEngine
 				// Lookups run only when a source row was found.
 				if ((hi) && it != null)
 				{
-					lookupResult = PZzPXZ(spFile, it, out hh, false);
+					lookupResult = ApplyLookupRow(spFile, it, out hh, false);
 					LzuhVZ = lf(LzuhVZ, lookupResult);
 					ubryP = ubryP || LzuhVZ != string.Empty;
 				}

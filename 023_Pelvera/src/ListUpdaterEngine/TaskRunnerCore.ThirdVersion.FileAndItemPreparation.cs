@@ -80,11 +80,11 @@ namespace ListUpdaterEngine
                 Hd6Am(file);
             }
 
-            // PZzPXZ runs only when a source row was matched. Its result replaces LzuhVZ instead
+            // ApplyLookupRow runs only when a source row was matched. Its result replaces LzuhVZ instead
             // of appending to it, so messages gathered earlier are lost here.
             if (eb && fe != null)
             {
-                LzuhVZ = PZzPXZ(file, fe, out ea);
+                LzuhVZ = ApplyLookupRow(file, fe, out ea);
                 // ubryP only ever goes from false to true in this method, so a later empty result
                 // cannot clear an earlier warning.
                 ubryP = ubryP || LzuhVZ != string.Empty;
@@ -228,7 +228,7 @@ namespace ListUpdaterEngine
             if (hasMappedColumns)
             {
                 // sourceRow stays null when no row matched, so B0GnYZ must accept a null row. The
-                // result is appended, unlike the PZzPXZ result above.
+                // result is appended, unlike the ApplyLookupRow result above.
                 DataRow sourceRow = null;
                 if (eb && fe != null)
                 {
@@ -321,7 +321,7 @@ namespace ListUpdaterEngine
             // the row step and the lookup step can both contribute to the same item's message.
             if (eb && fe != null)
             {
-                rowResult = PZzPXZ(item, fe, out ea, false);
+                rowResult = ApplyLookupRow(item, fe, out ea, false);
                 LzuhVZ = kp(LzuhVZ, rowResult);
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }

@@ -328,7 +328,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             if (this.ez && this.gi != null)
             {
-                LzuhVZ = PZzPXZ(listItem, this.gi, out ey);
+                LzuhVZ = ApplyLookupRow(listItem, this.gi, out ey);
                 // ubryP turns on once any metadata summary text exists, and it stays on once set.
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }
@@ -693,7 +693,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Applies one lookup row to a file and returns the change summary, or an empty string when
         /// nothing was recorded. Fields that are null or match acz, ada or adb are skipped.
         /// </summary>
-        private string PZzPXZ(r61hVZ.__n39ffb7a14bf91d51421f087a file, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.__n39ffb7a14bf91d51421f087a file, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
@@ -742,7 +742,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return string.Empty;
         }
 
-        private string PZzPXZ(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
