@@ -163,9 +163,9 @@ namespace DocumentImport
 			try
 			{
                 // Both operands are converted to double so the division keeps its fraction, e.g.
-                // NEChGZ=2, fp=3, j1TU1Z=5, fq=2 gives 6 + 2.5 = 8.5. With fq at zero, double
+                // percentPerStep=2, fp=3, currentStepPercent=5, fq=2 gives 6 + 2.5 = 8.5. With fq at zero, double
                 // division yields infinity or NaN instead of throwing.
-                elapsed = NEChGZ * fp + System.Convert.ToDouble(j1TU1Z) / System.Convert.ToDouble(fq);
+                elapsed = percentPerStep * fp + System.Convert.ToDouble(currentStepPercent) / System.Convert.ToDouble(fq);
 
 				string dateFormat;
 				if (ZLQ3L != Resources.ResourceStrings.ª())
@@ -177,7 +177,7 @@ namespace DocumentImport
 					dateFormat = AppConfig2.DateFormats.dbf;
 				}
 				// The cast to int truncates toward zero, so 8.5 is passed as 8.
-				C2TRfZ.__nb394c3d17d2110ec285b16dc(ez, dateFormat, currentPath, j1TU1Z, (int)elapsed);
+				C2TRfZ.__nb394c3d17d2110ec285b16dc(ez, dateFormat, currentPath, currentStepPercent, (int)elapsed);
 			}
 			catch (Exception ex)
 			{

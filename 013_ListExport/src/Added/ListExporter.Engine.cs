@@ -182,7 +182,7 @@ namespace ListExport
         /// <summary>Publishes the current status text and progress.</summary>
         private void Lrplb()
         {
-            TaskRunnerEventSource.RaiseMessageReceived(dn, dp, du, j1TU1Z);
+            TaskRunnerEventSource.RaiseMessageReceived(dn, dp, du, currentStepPercent);
         }
 
         private void tmrUpdateProgress()

@@ -260,7 +260,7 @@ namespace ListExport
         private int itemState;
         private bool itemUniqueRoleAssignment;
         private string itemUrl;
-        private int j1TU1Z;
+        private int currentStepPercent;
         private string KSsPu;
         private string lastappendcolumn;
         private DateTime lastExportDate;

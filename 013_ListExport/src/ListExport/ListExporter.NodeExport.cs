@@ -674,7 +674,7 @@ namespace ListExport
                 }
                 // The progress value is set to 100 before Lrplb runs and before the summary and
                 // dataset files are written.
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 SaveSummaryRow();
                 SaveDataSetFile();
@@ -1025,7 +1025,7 @@ namespace ListExport
                 {
                     du = StringTable.ReadStringAt34228Len74();
                 }
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 SaveSummaryRow();
                 SaveDataSetFile();

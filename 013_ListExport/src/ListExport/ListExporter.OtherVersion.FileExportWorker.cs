@@ -829,7 +829,7 @@ namespace ListExport
                         xo.hn = ExportStrings.д();
                     }
                     // Progress is forced to 100 before the summary is written.
-                    xo.j1TU1Z = 100;
+                    xo.currentStepPercent = 100;
                     xo.ExportToFile();
                     xo.WriteSummaryRow();
                     xo.SaveReport();

@@ -996,10 +996,10 @@ namespace ListUpdaterEngine
 
                 if (this.kg)
                 {
-                    // Progress is the current batch index ke times NEChGZ plus the share of j1TU1Z
+                    // Progress is the current batch index ke times percentPerStep plus the share of currentStepPercent
                     // over kf. kf of 0 gives infinity or NaN, and the (int) cast below then gives
                     // an undefined value.
-                    this.Wu0LBZ = (Convert.ToDouble(this.NEChGZ) * this.ke) + ((double)this.j1TU1Z / (double)this.kf);
+                    this.Wu0LBZ = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this.kf);
                 }
 
                 string nextPercentage = this.kf.ToString();

@@ -328,7 +328,7 @@ namespace ListUpdaterEngine
             // kf comes from the lookup or update file and is never checked for zero before this
             // division, so kf = 0 makes 1.0 / kf positive infinity and the step is Infinity rather
             // than an exception. Example: kf = 400 gives 0.25 percent per row.
-            NEChGZ = (1.0 / kf) * 100.0;
+            percentPerStep = (1.0 / kf) * 100.0;
             return true;
         }
 
@@ -922,7 +922,7 @@ namespace ListUpdaterEngine
                             }
 
                             kg = true;
-                            j1TU1Z = 100;
+                            currentStepPercent = 100;
                             ke = (ke + 1);
                             eaBt();
                             nk();

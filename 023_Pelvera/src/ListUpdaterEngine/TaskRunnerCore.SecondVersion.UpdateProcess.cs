@@ -699,7 +699,7 @@ namespace ListUpdaterEngine
                                 }
                                 
                                 ga = true;
-                                j1TU1Z = 100;
+                                currentStepPercent = 100;
                                 fy++;
                                 eaBt();
                                 ji();

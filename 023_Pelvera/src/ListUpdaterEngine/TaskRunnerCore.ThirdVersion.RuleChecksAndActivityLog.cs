@@ -558,18 +558,18 @@ namespace ListUpdaterEngine
                     // 120 gives 0.3083, then 0.31, then 31.
                     if ((awv >= 0) && (awv <= awu) && (awu > 0))
                     {
-                        j1TU1Z = (int)(Math.Round(awv / awu, 2) * 100);
+                        currentStepPercent = (int)(Math.Round(awv / awu, 2) * 100);
                     }
                     else
                     {
                         // A zero total, a negative count, or a count above the total is reported
                         // as 100 percent.
-                        j1TU1Z = 100;
+                        currentStepPercent = 100;
                     }
                 }
                 catch (Exception)
                 {
-                    j1TU1Z = 0;
+                    currentStepPercent = 0;
                 }
             }
         }
@@ -737,12 +737,12 @@ namespace ListUpdaterEngine
                 if (hr)
                 {
                     // Overall progress equals the completed share plus this step's percentage
-                    // divided by hq. For example, with NEChGZ 2, hp 25, j1TU1Z 50 and hq 4, the
+                    // divided by hq. For example, with percentPerStep 2, hp 25, currentStepPercent 50 and hq 4, the
                     // result is 62.5, which is reported as 62.
-                    Wu0LBZ = NEChGZ * hp + (j1TU1Z / (double)hq);
+                    Wu0LBZ = percentPerStep * hp + (currentStepPercent / (double)hq);
                 }
                 activity = XPmaEZ;
-                C2TRfZ.__nb394c3d17d2110ec285b16dc(gy, activity, gz, j1TU1Z, (int)Wu0LBZ);
+                C2TRfZ.__nb394c3d17d2110ec285b16dc(gy, activity, gz, currentStepPercent, (int)Wu0LBZ);
             }
             catch (Exception ex)
             {

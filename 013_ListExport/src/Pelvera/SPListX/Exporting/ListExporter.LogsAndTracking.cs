@@ -280,10 +280,10 @@ namespace Pelvera.SPListX.Exporting
                 // Wu0LBZ is reused.
                 if (mk == true)
                 {
-                    // NEChGZ * mi gives the completed-block base and j1TU1Z / mj adds the current
+                    // percentPerStep * mi gives the completed-block base and currentStepPercent / mj adds the current
                     // fraction. For example, 2 * 50 + 10 / 40 = 100.25, and the cast below
                     // truncates it to 100.
-                    Wu0LBZ = NEChGZ * mi + (double)j1TU1Z / (double)mj;
+                    Wu0LBZ = percentPerStep * mi + (double)currentStepPercent / (double)mj;
                 }
 
                 // The path shown in progress is chosen by priority: the physical export path, then
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
                 // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (ZLQ3L == bg.aex())
-                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {

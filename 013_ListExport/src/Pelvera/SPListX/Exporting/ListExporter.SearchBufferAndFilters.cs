@@ -327,7 +327,7 @@ namespace Pelvera.SPListX.Exporting
 
             // This is the percent that one item adds to the progress. For example, 40 items gives
             // 1/40*100 = 2.5. When fn is 0, double division yields infinity instead of throwing.
-            NEChGZ = (double)1 / (double)fn * 100;
+            percentPerStep = (double)1 / (double)fn * 100;
 
             azr = 1;
             azs = 0;

@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.kx = bg.aes();
 					}
 					// Progress is forced to 100 so the display completes whatever the result.
-					tc.j1TU1Z = 100;
+					tc.currentStepPercent = 100;
 					tc.Lrplb();
 					tc.ri();
 					tc.rj();

@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
                     kx = bg.aer();
                 else if (mh == ExportResult.InCompleteByCancellation)
                     kx = bg.aes();
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 ri();
                 rj();
@@ -612,7 +612,7 @@ namespace Pelvera.SPListX.Exporting
                     kx = bg.aer();
                 else if (mh == ExportResult.InCompleteByCancellation)
                     kx = bg.aes();
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 ri();
                 rj();
@@ -775,7 +775,7 @@ namespace Pelvera.SPListX.Exporting
                 // Progress is forced to 100 and the counters are reset after the mapping. Another
                 // task run on this instance then starts from zero.
                 ln = true;
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 XTG6kZ = 0;
                 GfrrfZ = 0;

@@ -302,7 +302,7 @@ namespace Pelvera.SPListX.Exporting
                 else if (fl == ExportResult.InCompleteByCancellation)
                     ec = b.ar.ahu();
 
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 ja();
                 jb();
@@ -479,7 +479,7 @@ namespace Pelvera.SPListX.Exporting
                 else if (fl == ExportResult.InCompleteByCancellation) runResult = RunTaskResult.InCompleteByCancellation;
 
                 es = true;
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
             }
             catch (Exception ex)
