@@ -347,7 +347,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (persistedViews != null)
                         {
-                            mj.jZmJJZ(mi, collectResult.Vr9RTZ(), 1, persistedViews, false, ViewGuid);                            
+                            mj.ExportItemAndAttachments(mi, collectResult.Vr9RTZ(), 1, persistedViews, false, ViewGuid);                            
                         }
                         else
                         {

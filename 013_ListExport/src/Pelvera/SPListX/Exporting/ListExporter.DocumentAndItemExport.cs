@@ -637,7 +637,7 @@ namespace Pelvera.SPListX.Exporting
             /// then metadata for the current item. isNested suppresses the final result row for
             /// items logged through a parent.
             /// </summary>
-            private void jZmJJZ(string folderPath, string fileName, double progressStep, object remoteObject, bool isNested, System.Guid jobId)
+            private void ExportItemAndAttachments(string folderPath, string fileName, double progressStep, object remoteObject, bool isNested, System.Guid jobId)
             {
                 // Logging is on by default. Paths that write their own rows turn it off.
                 jg = true;

@@ -481,7 +481,7 @@ namespace Pelvera.SPListX.Exporting {
                         if (umLokZ) {
                             if (exportAsItem) {
                                 itemName = pj(closure.IKGNs.__n0e1977c003de40bf4804af25());
-                                jZmJJZ(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
+                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
                                 CZZm0Z(folderUrl);
                                 E1WXf = string.Concat(folderUrl, bg.җ());
                                 OOkLy = 1;

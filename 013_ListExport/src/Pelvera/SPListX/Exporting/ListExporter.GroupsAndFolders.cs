@@ -322,7 +322,7 @@ namespace Pelvera.SPListX.Exporting
                                     if (exportListDirectly)
                                     {
                                         listFileName = kg(folder.__n0e1977c003de40bf4804af25());
-                                        jZmJJZ(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
+                                        ExportItemAndAttachments(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
                                         CZZm0Z(folderTitle);
                                         E1WXf = folderTitle + b.ar.vp();
                                         OOkLy = 1;

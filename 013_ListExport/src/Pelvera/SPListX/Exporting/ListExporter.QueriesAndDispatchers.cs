@@ -455,7 +455,7 @@ namespace Pelvera.SPListX.Exporting
                             // The literal 1 and false are passed as they stand. The view id ties
                             // the saved item to the view that was used, and it is Guid.Empty when
                             // there is none.
-                            tx.jZmJJZ(
+                            tx.ExportItemAndAttachments(
                                 tw,
                                 itemResult.Vr9RTZ(),
                                 1,

@@ -171,7 +171,7 @@ namespace Pelvera.SPListX.Exporting
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
-                                // instead of jZmJJZ.
+                                // instead of ExportItemAndAttachments.
                                 if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
                                 {
                                     if (recurrenceData != null && !recurrenceData.Id.Equals(be.atu(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
@@ -189,7 +189,7 @@ namespace Pelvera.SPListX.Exporting
                                     if (status1)
                                     {
                                         string folderPath = lc(listItem.__n0e1977c003de40bf4804af25());
-                                        jZmJJZ(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
+                                        ExportItemAndAttachments(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
                                         CZZm0Z(tempList);
 
                                         E1WXf = tempList + be.afq();

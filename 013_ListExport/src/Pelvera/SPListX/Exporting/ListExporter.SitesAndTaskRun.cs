@@ -316,7 +316,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (nv(drDtpZ))
                             {
-                                jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
+                                ExportItemAndAttachments(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
                             }
                             else
                             {
@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (nv(drDtpZ))
                             {
-                                jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
+                                ExportItemAndAttachments(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
                             }
                             else
                             {

@@ -253,7 +253,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (lo(drDtpZ))
                             {
-                                jZmJJZ(gc, enteredFile, 1, requestObject, false, System.Guid.Empty);
+                                ExportItemAndAttachments(gc, enteredFile, 1, requestObject, false, System.Guid.Empty);
                             }
                             else
                             {
