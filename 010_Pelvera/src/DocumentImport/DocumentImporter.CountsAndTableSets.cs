@@ -597,7 +597,7 @@ namespace DocumentImport
 			gh = new List<DataColumn>();
 			gi = new List<DataColumn>();
 			databasePath = string.Empty;
-            aYoSiZ = "";
+            metadataFileStatus = "";
             go = "";
 			da4So = Resources.ResourceStrings.byj();
 			gp = Resources.ResourceStrings.byj();
@@ -699,12 +699,12 @@ namespace DocumentImport
 				// the table keeps a single summary row.
 				if (eq == null)
 				{
-                    eq = ep.Rows.Add(gn, MUwWw, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb);
+                    eq = ep.Rows.Add(gn, MUwWw, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb);
 				}
 				else
 				{
 					// The value order must match the column order defined in CreateLogTables.
-					eq.ItemArray = new object[] { gn, MUwWw, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb };
+					eq.ItemArray = new object[] { gn, MUwWw, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb };
 				}
 
 				ep.AcceptChanges();

@@ -12,7 +12,7 @@ namespace ListUpdaterEngine
             {
                 if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet))
                 {
-                    aYoSiZ = b.y.anu();
+                    metadataFileStatus = b.y.anu();
                     ooBIY = gn.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // && binds tighter than ||, so UseModel alone takes every sheet column, while
@@ -76,14 +76,14 @@ namespace ListUpdaterEngine
                 // gets a fixed message, otherwise the exception text is shown.
                 if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
                 {
-                    aYoSiZ = b.y.anx();
+                    metadataFileStatus = b.y.anx();
                 }
                 else
                 {
-                    aYoSiZ = ex.Message.Trim();
+                    metadataFileStatus = ex.Message.Trim();
                 }
             }
-            // Also reached when ef reports failure without throwing; in that case aYoSiZ and go
+            // Also reached when ef reports failure without throwing; in that case metadataFileStatus and go
             // keep their earlier values.
             return false;
         }
@@ -97,7 +97,7 @@ namespace ListUpdaterEngine
             {
                 if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet, out rowsCount))
                 {
-                    aYoSiZ = b.y.anu();
+                    metadataFileStatus = b.y.anu();
                     ooBIY = gn.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // Same precedence as in la: the ImportAll and template-name tests apply only
@@ -150,11 +150,11 @@ namespace ListUpdaterEngine
                 MUwWw++;
                 if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
                 {
-                    aYoSiZ = b.y.anx();
+                    metadataFileStatus = b.y.anx();
                 }
                 else
                 {
-                    aYoSiZ = ex.Message.Trim();
+                    metadataFileStatus = ex.Message.Trim();
                 }
             }
 

@@ -181,7 +181,7 @@ namespace ListUpdaterEngine
             gh = new char[] { '"', '/', ' ' };
             gk = string.Empty;
             gl = string.Empty;
-            aYoSiZ = string.Empty;
+            metadataFileStatus = string.Empty;
             DHnxq = "";
             Z4Pz7Z = "";
             gv = "";
@@ -279,7 +279,7 @@ namespace ListUpdaterEngine
             {
                 if (gn.Lookup.MetadataFile != "")
                 {
-                    aYoSiZ = "";
+                    metadataFileStatus = "";
 
                     // When the batch file also serves as the lookup file, lb sets kf. In update
                     // modes kf is read again below, so that value is replaced there.
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    aYoSiZ = b.y.arw();
+                    metadataFileStatus = b.y.arw();
                     n7MJd();
                 }
             }
