@@ -76,7 +76,7 @@ namespace __n9571a7e38acef1757c493517
         {
             foreach (ColumnDefinition own in this)
             {
-                if (string.Equals(own.d6vDpZ(), column.d6vDpZ(), System.StringComparison.Ordinal)) return own;
+                if (string.Equals(own.GetInternalName(), column.GetInternalName(), System.StringComparison.Ordinal)) return own;
             }
             return column;
         }
@@ -86,11 +86,11 @@ namespace __n9571a7e38acef1757c493517
         {
             foreach (ColumnDefinition column in this)
             {
-                if (string.Equals(column.d6vDpZ(), name, System.StringComparison.Ordinal)) return column;
+                if (string.Equals(column.GetInternalName(), name, System.StringComparison.Ordinal)) return column;
             }
             foreach (ColumnDefinition column in this)
             {
-                if (string.Equals(column.ytPx1Z(), name, System.StringComparison.OrdinalIgnoreCase)) return column;
+                if (string.Equals(column.GetDisplayName(), name, System.StringComparison.OrdinalIgnoreCase)) return column;
             }
             return null;
         }
@@ -137,7 +137,7 @@ namespace __n9571a7e38acef1757c493517
         public string GetCultureName() { return new System.Globalization.CultureInfo(_list.ParentWeb.LCID).Name; }
 
         /// <summary>The web node the list is in.</summary>
-        public ListNode KsvQaZ() { return new ListNode(_list.ParentWeb); }
+        public ListNode GetWeb() { return new ListNode(_list.ParentWeb); }
 
         public void Dispose()
         {

@@ -138,7 +138,7 @@ namespace DocumentImport
 			SYKVk = 0.0;
 			fh = 0.0;
 			fL1G9 = 0.0;
-			VQ4KzZ = 0;
+			handledItemCount = 0;
 			fi = 0;
 			fj = 0;
 			NNjy9 = 0;
@@ -163,9 +163,9 @@ namespace DocumentImport
 			try
 			{
                 // Both operands are converted to double so the division keeps its fraction, e.g.
-                // NEChGZ=2, fp=3, j1TU1Z=5, fq=2 gives 6 + 2.5 = 8.5. With fq at zero, double
+                // percentPerStep=2, fp=3, currentStepPercent=5, fq=2 gives 6 + 2.5 = 8.5. With fq at zero, double
                 // division yields infinity or NaN instead of throwing.
-                elapsed = NEChGZ * fp + System.Convert.ToDouble(j1TU1Z) / System.Convert.ToDouble(fq);
+                elapsed = percentPerStep * fp + System.Convert.ToDouble(currentStepPercent) / System.Convert.ToDouble(fq);
 
 				string dateFormat;
 				if (ZLQ3L != Resources.ResourceStrings.ª())
@@ -177,7 +177,7 @@ namespace DocumentImport
 					dateFormat = AppConfig2.DateFormats.dbf;
 				}
 				// The cast to int truncates toward zero, so 8.5 is passed as 8.
-				_eventSource.__nb394c3d17d2110ec285b16dc(ez, dateFormat, currentPath, j1TU1Z, (int)elapsed);
+				_eventSource.__nb394c3d17d2110ec285b16dc(ez, dateFormat, currentPath, currentStepPercent, (int)elapsed);
 			}
 			catch (Exception ex)
 			{
@@ -196,7 +196,7 @@ namespace DocumentImport
 		{
 			get
 			{
-				return KBiSCZ;
+				return logDataSet;
 			}
 		}
 		#endregion
@@ -205,7 +205,7 @@ namespace DocumentImport
 
 		private void CreateDataTables()
 		{
-			KBiSCZ = new DataSet(Resources.ResourceStrings.cgs());
+			logDataSet = new DataSet(Resources.ResourceStrings.cgs());
 			Q1G7D = new DataTable(Resources.ResourceStrings.cgt());
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgu(), typeof(bool), "", MappingType.Attribute));
@@ -214,34 +214,34 @@ namespace DocumentImport
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgw(), typeof(bool), "", MappingType.Attribute));
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgx(), typeof(string), "", MappingType.Attribute));
 			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgy(), typeof(string), "", MappingType.Attribute));
-			uGStPZ = new DataTable(Resources.ResourceStrings.cgz());
+			logColumnTable = new DataTable(Resources.ResourceStrings.cgz());
 			// The parent key column is Hidden because nesting already places the row under its
 			// parent in the XML.
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.cha(), typeof(string), "", MappingType.Hidden));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.aza(), typeof(string), "", MappingType.Attribute));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.chb(), typeof(bool), "", MappingType.Attribute));
-			uGStPZ.Columns.Add(new DataColumn(Resources.ResourceStrings.bmy(), typeof(bool), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cha(), typeof(string), "", MappingType.Hidden));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.aza(), typeof(string), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.chb(), typeof(bool), "", MappingType.Attribute));
+			logColumnTable.Columns.Add(new DataColumn(Resources.ResourceStrings.bmy(), typeof(bool), "", MappingType.Attribute));
 			lOsF0Z = new DataTable(Resources.ResourceStrings.bes());
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.cha(), typeof(string), "", MappingType.Hidden));
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.chc(), typeof(bool), "", MappingType.Attribute));
 
-			KBiSCZ.Tables.Add(Q1G7D);
-			KBiSCZ.Tables.Add(uGStPZ);
-			KBiSCZ.Tables.Add(lOsF0Z);
+			logDataSet.Tables.Add(Q1G7D);
+			logDataSet.Tables.Add(logColumnTable);
+			logDataSet.Tables.Add(lOsF0Z);
 
 			// The primary key is what lets AddLibraryEntry look a library up with Rows.Find.
 			Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[Resources.ResourceStrings.avu()] };
 			// With constraints on, a foreign key is created, so a child row must name a parent key
 			// that already exists. That is why the parent row is added first. Nested makes
 			// WriteXml put child rows inside their parent element.
-			DataRelation dr1 = new DataRelation(Resources.ResourceStrings.chd(), Q1G7D.Columns[Resources.ResourceStrings.avu()], uGStPZ.Columns[Resources.ResourceStrings.cha()], true);
+			DataRelation dr1 = new DataRelation(Resources.ResourceStrings.chd(), Q1G7D.Columns[Resources.ResourceStrings.avu()], logColumnTable.Columns[Resources.ResourceStrings.cha()], true);
 			dr1.Nested = true;
 			DataRelation dr2 = new DataRelation(Resources.ResourceStrings.che(), Q1G7D.Columns[Resources.ResourceStrings.avu()], lOsF0Z.Columns[Resources.ResourceStrings.cha()], true);
 			dr2.Nested = true;
-			KBiSCZ.Relations.Add(dr1);
-			KBiSCZ.Relations.Add(dr2);
+			logDataSet.Relations.Add(dr1);
+			logDataSet.Relations.Add(dr2);
 		}
 
 		private void PushListUpdates()
@@ -356,13 +356,13 @@ namespace DocumentImport
                             {
                                 // A failure on one column is caught inside the loop so the
                                 // remaining columns are still recorded.
-                                uGStPZ.Rows.Add(library.deu, column.ColumnName, field.Kind, true, field.IsEnabled);
+                                logColumnTable.Rows.Add(library.deu, column.ColumnName, field.Kind, true, field.IsEnabled);
                             }
                             else
                             {
                                 // A column with no mapped field is still recorded, with an empty
                                 // kind and both flags false, and the mismatch is logged.
-                                uGStPZ.Rows.Add(library.deu, column.ColumnName, "", false, false);
+                                logColumnTable.Rows.Add(library.deu, column.ColumnName, "", false, false);
                                 LogLibraryActivity(TaskLibraryActivityType.LibraryColumnUnMatch, library.deu, column.ColumnName);
                             }
                         }
@@ -383,7 +383,7 @@ namespace DocumentImport
 
                     // Accepting changes marks all new rows as unchanged.
                     Q1G7D.AcceptChanges();
-                    uGStPZ.AcceptChanges();
+                    logColumnTable.AcceptChanges();
                     lOsF0Z.AcceptChanges();
 
 					existingRow = null;
@@ -403,7 +403,7 @@ namespace DocumentImport
 				// The file is written as UTF-16 (Encoding.Unicode) and replaces any earlier file
 				// at that path.
 				writer = new XmlTextWriter(bm + Resources.ResourceStrings.cgd(), System.Text.Encoding.Unicode);
-				KBiSCZ.WriteXml(writer);
+				logDataSet.WriteXml(writer);
 			}
 			catch (Exception ex)
 			{
@@ -546,7 +546,7 @@ namespace DocumentImport
 			cl = new DataSet();
 			
 			AMjZSZ = true;
-			YU5yFZ = DateTime.Now;
+			createdDate = DateTime.Now;
 			da = DateTime.Now;
 			FdfXU = DateTime.Now;
 			qPBhn = DateTime.Now;
@@ -565,7 +565,7 @@ namespace DocumentImport
 			dj = Resources.ResourceStrings.Щ();
 			dk = Resources.ResourceStrings.Щ();
 			dl = string.Empty;
-			Lg3ShZ = string.Empty;
+			modifiedByAccount = string.Empty;
 			dm = string.Empty;
 			dn = string.Empty;
 			dp = "";
@@ -597,7 +597,7 @@ namespace DocumentImport
 			gh = new List<DataColumn>();
 			gi = new List<DataColumn>();
 			databasePath = string.Empty;
-            aYoSiZ = "";
+            metadataFileStatus = "";
             go = "";
 			da4So = Resources.ResourceStrings.byj();
 			gp = Resources.ResourceStrings.byj();
@@ -649,9 +649,9 @@ namespace DocumentImport
 			SaveStateRow();
 			
 			// The logs are opened only after the state has been reset and saved.
-			cTivtZ(vnGfXZ);
-			StartDetailLog(vnGfXZ);
-			StartWarningLog(vnGfXZ);
+			cTivtZ(taskLogFolder);
+			StartDetailLog(taskLogFolder);
+			StartWarningLog(taskLogFolder);
 			
 			return true;
 		}
@@ -699,12 +699,12 @@ namespace DocumentImport
 				// the table keeps a single summary row.
 				if (eq == null)
 				{
-                    eq = ep.Rows.Add(gn, MUwWw, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb);
+                    eq = ep.Rows.Add(gn, MUwWw, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb);
 				}
 				else
 				{
 					// The value order must match the column order defined in CreateLogTables.
-					eq.ItemArray = new object[] { gn, MUwWw, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb };
+					eq.ItemArray = new object[] { gn, MUwWw, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb };
 				}
 
 				ep.AcceptChanges();
@@ -736,13 +736,13 @@ namespace DocumentImport
 				{
 					// Seventeen values in the same order as the seventeen columns of S7Jev. A
 					// mismatch fails the add and is logged below.
-					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo);
+					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, handledItemCount, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo);
 					TBRI1Z = XPmaEZ;
 					et = libraryName;
 				}
 				else
 				{
-                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo};
+                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, handledItemCount, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo};
 				}
 
 				S7Jev.AcceptChanges();

@@ -157,7 +157,7 @@ namespace DocumentImport
                             }
                             else {
                                 string createdUserId = string.Empty;
-                                string createdUserName = parentSet.KsvQaZ().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
+                                string createdUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdUserName);
                             }
                             if (xl != null && xl.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
@@ -165,7 +165,7 @@ namespace DocumentImport
                             }
                             else {
                                 string modifiedUserId = string.Empty;
-                                string modifiedUserName = parentSet.KsvQaZ().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
+                                string modifiedUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(), modifiedUserName);
                             }
                         }
@@ -181,17 +181,17 @@ namespace DocumentImport
                         if (!targetSource.__ncaf97de34d89f8a7e0b0c006()) {
                             // Template path: the content type starts with the bqf prefix, xw
                             // allows templates (dos), and the request asks for one.
-                            if (contentType != null && contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
+                            if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
                                 try {
                                     // On SP2010 with dor set, the content type is applied through
                                     // xw and the folder is then updated; success reflects only the
                                     // final D9k1V call.
                                     if (xw != null && xw.dor && QuotaController.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
-                                        success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.xRXJGZ,targetSource.RpBinZ(),true);
+                                        success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
                                         success = targetSource.D9k1V();
                                     }
                                     else {
-                                        success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.xRXJGZ);
+                                        success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.Id);
                                     }
                                 }
                                 catch (Exception assignEx) {
@@ -204,9 +204,9 @@ namespace DocumentImport
                                     // vy is set only when the parent has the rlHaW or
                                     // content-approval flag, so later approval handling runs only
                                     // on lists that need it.
-                                    if (targetSource.xmaZdZ().rlHaW()||targetSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                                    if (targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        if (contentType != null && contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
+                                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && xw != null && xw.dos && useTemplate != false) {
                                             vy = targetSource;
                                         }
                                     }
@@ -218,18 +218,18 @@ namespace DocumentImport
                                     // template is requested and otherwise falls back to the bqg
                                     // default. Other bqg-prefixed types are kept as they are.
                                     // Anything else uses bqg.
-                                    if (contentType!=null&&contentType.xRXJGZ.StartsWith(Resources.Messages.bqg(),StringComparison.InvariantCultureIgnoreCase))
+                                    if (contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqg(),StringComparison.InvariantCultureIgnoreCase))
                                     {
-                                        if ((contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))) {
+                                        if ((contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))) {
                                             if (useTemplate) {
-                                                contentTypeId=contentType.xRXJGZ;
+                                                contentTypeId=contentType.Id;
                                             }
                                             else {
                                                 contentTypeId = Resources.Messages.bqg();
                                             }
                                         }
                                         else {
-                                            contentTypeId = contentType.xRXJGZ;
+                                            contentTypeId = contentType.Id;
                                         }
                                     } 
                                     else {
@@ -250,12 +250,12 @@ namespace DocumentImport
                                     else {
                                         // The extra preparation call is made only when the request
                                         // manager reports level 2 or higher.
-                                        if ((int)parentSet.KsvQaZ().RequestManager.xFLKoZ()>=2) {
+                                        if ((int)parentSet.GetWeb().RequestManager.xFLKoZ()>=2) {
                                             targetSource.__nbcc0a91c7bd58cc4d081c7cc();
                                         }
                                         // A bqf-prefixed type is never used on this path; it is
                                         // always created with the bqg default instead.
-                                        if (contentType!=null&&!contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))
+                                        if (contentType!=null&&!contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase))
                                         { 
                                             try
                                             {
@@ -326,17 +326,17 @@ namespace DocumentImport
                             // here is only logged.
                             success = true;
                             try {
-                                if (targetSource.__n1fd7df15d30aa2581820c364()!= null && targetSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
+                                if (targetSource.__n1fd7df15d30aa2581820c364()!= null && targetSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)) {
                                     vy = targetSource;
                                 }
                                 // Approval runs only on a forced template create into a list that
                                 // needs approval. Approval status 0 approves the item; any other
                                 // status leaves it unapproved.
-                                if ((targetSource.xmaZdZ().rlHaW()||targetSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
-                                    && contentType!=null&&contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&xw!=null&&xw.dos
+                                if ((targetSource.GetList().rlHaW()||targetSource.GetList().__n1c5b1d8e326d96069b1abf1a())
+                                    && contentType!=null&&contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase)&&xw!=null&&xw.dos
                                     && useTemplate && forceCreate) {
                                     bool approveItem = true;
-                                    if (targetSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a()) {
+                                    if (targetSource.GetList().__n1c5b1d8e326d96069b1abf1a()) {
                                         if ((int)approvalStatus == 0)
                                         {
                                             approveItem = true;
@@ -351,10 +351,10 @@ namespace DocumentImport
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
-                                        xw.auy(targetSource.xmaZdZ(),targetSource.xmaZdZ().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                        xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
                                     }
                                     targetSource.D9k1V();
-                                    xw.auy(targetSource.xmaZdZ(),targetSource.xmaZdZ().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                    xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
                                     RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
                                     UpsertRecord(targetSource.__na125081a0ea7a5c88b26f709(),sourcePath, StartTime, ExportFolder);
@@ -377,7 +377,7 @@ namespace DocumentImport
                     if (success) {
                         // Outcome text: template assigned gives status 1, template not assigned
                         // gives 20 and clears messages, created gives 1, otherwise 20.
-                        if (contentType != null && contentType.xRXJGZ.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && useTemplate != false) {
+                        if (contentType != null && contentType.Id.StartsWith(Resources.Messages.bqf(), StringComparison.InvariantCultureIgnoreCase) && useTemplate != false) {
                               if (assigned) {
                                   record.dmq = Resources.Messages.bql();
                                 record.IivpQ = 1;
@@ -401,7 +401,7 @@ namespace DocumentImport
                         }
                         // Permissions are mapped from NTFS only on server versions above 1. A
                         // retry skips it so permissions are not applied twice.
-                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1) {
+                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1) {
                             if (wa) {
                                 if (!isRetry) {
                                     if(e.dnn){
@@ -422,7 +422,7 @@ namespace DocumentImport
                         // Content approval is applied for the two named task types, on SharePoint
                         // Online, or whenever folder approval is set to something other than
                         // DoNotChange.
-                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
+                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
                             adc(parentSet, targetSource, outcome.dmv);
                         }
                     }
@@ -489,7 +489,7 @@ namespace DocumentImport
                 itemName = context.dna;
                 filePath = context.dnd;
                 fileItem = session as FileItem;
-                parentSet = fileItem.xmaZdZ();
+                parentSet = fileItem.GetList();
                 // When the file limit is reached, the item is logged and skipped, and
                 // EvalLimitReached records whether the evaluation restriction caused it.
                 if (!CanImportFiles)
@@ -717,7 +717,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && IndexFile(fileItem,string.Empty, "", itemId)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordItemWithSize(itemId, fileItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), 0);
+                                RecordItemWithSize(itemId, fileItem.GetList().__na125081a0ea7a5c88b26f709(), 0);
                             }
                             else {
                                 ApplyQuotedValue(ref fileItem,quoteValue);
@@ -731,7 +731,7 @@ namespace DocumentImport
                         if (outcome.LV1Y6 == true && ProcessFolderEntry(folderSource, Resources.Messages.bgg(), "", itemId,true,outcome.dmz,true)) {
                             if (IncludeHeaders) {
                                 WriteMainEntry(outcome.dmw);
-                                RecordMissingItem(itemId, folderSource.xmaZdZ().__na125081a0ea7a5c88b26f709(), false);
+                                RecordMissingItem(itemId, folderSource.GetList().__na125081a0ea7a5c88b26f709(), false);
                             }
                             else {
                                 ProcessImportItem(outcome);

@@ -439,7 +439,7 @@ namespace DocumentImport
 
                         record.dmo = System.DateTime.Now;
                         WriteMainEntry(record);
-                        RecordFolderWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFolderWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                         return false;
                     }
 
@@ -447,7 +447,7 @@ namespace DocumentImport
                     // check also uses it to pick its message.
                     if ((false ==
                          IsValidFileName(item.__na125081a0ea7a5c88b26f709(),
-                             item.KsvQaZ().RequestManager.__n78bfdc7f811c06f6192cf353())))
+                             item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
                         {
@@ -475,13 +475,13 @@ namespace DocumentImport
                         }
 
                         WriteMainEntry(record);
-                        RecordFileWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                         return false;
                     }
 
                     if ((false ==
                          IsWithinLengthLimits(item.__na125081a0ea7a5c88b26f709(),
-                             item.KsvQaZ().RequestManager.__n78bfdc7f811c06f6192cf353())))
+                             item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())))
                     {
                         if ((TaskType != Resources.Messages.bfo() && TaskType != Resources.Messages.bfw()))
                         {
@@ -500,7 +500,7 @@ namespace DocumentImport
                             record.dmq = Resources.Messages.bpw();
                         }
 
-                        if (item.KsvQaZ().RequestManager.__n78bfdc7f811c06f6192cf353())
+                        if (item.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())
                         {
                             record.dmp = Resources.Messages.bye();
                         }
@@ -510,7 +510,7 @@ namespace DocumentImport
                         }
 
                         WriteMainEntry(record);
-                        RecordFileWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                        RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                         return false;
                     }
 
@@ -622,7 +622,7 @@ namespace DocumentImport
                                 record.dmp = ruleMessage;
                                 record.dmo = System.DateTime.Now;
 
-                                RecordFileWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                                RecordFileWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                             }
                             else
                             {
@@ -650,7 +650,7 @@ namespace DocumentImport
                                     }
                                 }
 
-                                RecordFolderWithSize(id, item.xmaZdZ().__na125081a0ea7a5c88b26f709(), sizeKb);
+                                RecordFolderWithSize(id, item.GetList().__na125081a0ea7a5c88b26f709(), sizeKb);
                             }
 
                             WriteMainEntry(record);

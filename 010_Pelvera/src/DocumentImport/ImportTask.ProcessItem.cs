@@ -218,8 +218,8 @@ namespace DocumentImport
                             // These lengths include the server-side root prefix, because the
                             // limits apply to the whole stored path and not just the
                             // library-relative part.
-                            string fullPath = ResultStream.KsvQaZ().__n35486bd99d56c30be7b46863() + Messages.Й() + targetFilePath;
-                            string parentFullPath = ResultStream.KsvQaZ().__n35486bd99d56c30be7b46863() + Messages.Й() + targetUrl;
+                            string fullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetFilePath;
+                            string parentFullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetUrl;
                             string extension = string.Empty;
                             string baseName = targetFileName;
                             string shortName = targetFileName;
@@ -232,7 +232,7 @@ namespace DocumentImport
                                 extension = shortName.Substring(shortName.LastIndexOf(Messages.bkq()));
                                 baseName = shortName.Substring(0, shortName.LastIndexOf(Messages.bkq()));
                             }
-                            if (ResultStream.KsvQaZ().RequestManager.__n78bfdc7f811c06f6192cf353())
+                            if (ResultStream.GetWeb().RequestManager.__n78bfdc7f811c06f6192cf353())
                             {
                                 // Remote paths are capped at 250 characters here and 260
                                 // otherwise; the base name is cut so that parent path plus name
@@ -298,14 +298,14 @@ namespace DocumentImport
                         {
                             // The file-level exclusion keeps permissions unless the second
                             // condition holds.
-                            if (vy.xmaZdZ().rlHaW() || vy.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                            if (vy.GetList().rlHaW() || vy.GetList().__n1c5b1d8e326d96069b1abf1a())
                             {
                                 bool keepPermissions = true;
-                                if (vy.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                                if (vy.GetList().__n1c5b1d8e326d96069b1abf1a())
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.auy(vy.xmaZdZ(), vy.xmaZdZ().__n75d6f53eed260574c386292f(), vy.RelativeUrl, keepPermissions, "");
+                                ExclusionRules.auy(vy.GetList(), vy.GetList().__n75d6f53eed260574c386292f(), vy.RelativeUrl, keepPermissions, "");
                                 ErrorMessage = vy.RelativeUrl;
                             }
                         }
@@ -414,10 +414,10 @@ namespace DocumentImport
                                         }
                                         // The segment becomes the new parent only when headers are
                                         // included, or when the segment has no such object, or
-                                        // when its xRXJGZ does not start with the bqf prefix.
+                                        // when its Id does not start with the bqf prefix.
                                         // Otherwise later segments and the folder are placed under
                                         // the previous target.
-                                        if (IncludeHeaders || (object)segmentSource.__n1fd7df15d30aa2581820c364() == null || (object)segmentSource.__n1fd7df15d30aa2581820c364() != null && !segmentSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (IncludeHeaders || (object)segmentSource.__n1fd7df15d30aa2581820c364() == null || (object)segmentSource.__n1fd7df15d30aa2581820c364() != null && !segmentSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             parentSource = segmentSource;
                                             targetUrl = segmentSource.RelativeUrl;
@@ -460,7 +460,7 @@ namespace DocumentImport
                                         // When the value reported by this remote object is above
                                         // 2, the folder inherits dni from the request. At 2 or
                                         // below, dni is always set to true.
-                                        if ((int)folderSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
+                                        if ((int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
                                         {
                                             folderRequest.dni = request.dnu;
                                         }
@@ -644,7 +644,7 @@ namespace DocumentImport
                                                 }
                                                 else
                                                 {
-                                                    if (!vx.xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                    if (!vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                     }
@@ -656,7 +656,7 @@ namespace DocumentImport
                                             }
                                             else
                                             {
-                                                if (!folderSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                                if (!folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                                 {
                                                     subTargetUrl = folderSource.RelativeUrl;
                                                 }
@@ -666,7 +666,7 @@ namespace DocumentImport
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
                                                     // so subfolders get dnu = false.
-                                                    if (folderSource.__n1fd7df15d30aa2581820c364().xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
+                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                         inheritFlag = false;
@@ -724,11 +724,11 @@ namespace DocumentImport
                                 // This runs after all children are done, so the exclusion applies
                                 // to the finished folder. keepPermissions is the negation of the
                                 // second check, as in the file branch.
-                                if (vx != null && vx.xRXJGZ.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (vx != null && vx.Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    if (folderSource.xmaZdZ().rlHaW() || folderSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a())
+                                    if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        ExclusionRules.auy(folderSource.xmaZdZ(), folderSource.xmaZdZ().__n75d6f53eed260574c386292f(), folderSource.RelativeUrl, !folderSource.xmaZdZ().__n1c5b1d8e326d96069b1abf1a(), "");
+                                        ExclusionRules.auy(folderSource.GetList(), folderSource.GetList().__n75d6f53eed260574c386292f(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
                                         ErrorMessage = folderSource.RelativeUrl;
                                     }
                                 }

@@ -168,14 +168,14 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.webUrl = info.KsvQaZ().__n35486bd99d56c30be7b46863();
-				this._listGuid = info.xmaZdZ().__n75d6f53eed260574c386292f();
+				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
+				this._listGuid = info.GetList().__n75d6f53eed260574c386292f();
 				this.index = absoluteIndex;
 				// Records CompletedSize when the request is built, before OnCollect can reset it
 				// to 0 at the start of a block.
 				this.blockStartIndex = this.task.CompletedSize;
 				
-				this.WpXGV = this.task.ResultStream.KsvQaZ();
+				this.WpXGV = this.task.ResultStream.GetWeb();
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
@@ -348,12 +348,12 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.webUrl = info.KsvQaZ().__n35486bd99d56c30be7b46863();
-				this._listGuid = info.xmaZdZ().__n75d6f53eed260574c386292f();
+				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
+				this._listGuid = info.GetList().__n75d6f53eed260574c386292f();
 				this.subItemIndex = index;
 				this.blockStartIndex = this.task.CompletedSize;
 				
-				this.WpXGV = this.task.ResultStream.KsvQaZ();
+				this.WpXGV = this.task.ResultStream.GetWeb();
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
@@ -584,7 +584,7 @@ namespace DocumentImport
 			public bool MatchesName(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
 			{
 				// Ordinal, case-sensitive comparison, unlike the title and name filters below.
-				return string.Equals(field.__ne4a280d20f0fb19bff4121a7, Column.ytPx1Z());
+				return string.Equals(field.__ne4a280d20f0fb19bff4121a7, Column.GetDisplayName());
 			}
 		}
 		
@@ -598,7 +598,7 @@ namespace DocumentImport
 			{
 				// Invariant culture and case-insensitive, so a title differing only in case still
 				// matches.
-				return string.Equals(field.V5SPPZ, mapping.d6vDpZ(), StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(field.V5SPPZ, mapping.GetInternalName(), StringComparison.InvariantCultureIgnoreCase);
 			}
 		}
 		
@@ -610,7 +610,7 @@ namespace DocumentImport
 			
 			public bool MatchesFirstValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
 			{
-				return string.Equals(columnMapping.d6vDpZ(), name, StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
 			public bool MatchesSecondValue(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
@@ -620,7 +620,7 @@ namespace DocumentImport
 			
 			public bool MatchesThirdValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
 			{
-				return string.Equals(columnMapping.d6vDpZ(), name, StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
 		}
 		

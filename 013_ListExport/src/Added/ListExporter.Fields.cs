@@ -260,7 +260,7 @@ namespace ListExport
         private int itemState;
         private bool itemUniqueRoleAssignment;
         private string itemUrl;
-        private int j1TU1Z;
+        private int currentStepPercent;
         private string KSsPu;
         private string lastappendcolumn;
         private DateTime lastExportDate;
@@ -595,7 +595,7 @@ namespace ListExport
         private string gc;
         private int GfrrfZ;
         private ExportModel.RemoteClientFactory hd;
-        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b iRmysZ;
+        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b listColumns;
         private bool isAccountExportExceeded;
         private bool isItemSkipped;
         private string itemAppendedPath;
@@ -617,7 +617,7 @@ namespace ListExport
         private __n9571a7e38acef1757c493517.ListNode ppyWz;
         private List<App.ExportFilters.CompositeRule> rulesCollectionObject;
         private double totalDocumentSize;
-        private int VQ4KzZ;
+        private int handledItemCount;
 
         partial class FolderExportHandler
         {

@@ -32,29 +32,29 @@ namespace ListExport
 						{
 							if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 							{
-								field.DisplayName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+								field.DisplayName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 							}
 						}
 						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
-							if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.d6vDpZ()))
+							if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.GetInternalName()))
 							{
 								if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.Ү())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(DateTime)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(DateTime)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ҳ())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ReadText0382())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
 								else
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(string)));
+									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(string)));
 								}
 							}
 						}
@@ -122,7 +122,7 @@ namespace ListExport
 							{
 								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -133,7 +133,7 @@ namespace ListExport
 							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
-								if (string.Equals(column.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									found = true;
 									// On a type match the sub-rule takes the column's exact
@@ -142,8 +142,8 @@ namespace ListExport
 									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
-										subRules.DisplayName = column.ytPx1Z();
-										subRules.InternalName = column.d6vDpZ();
+										subRules.DisplayName = column.GetDisplayName();
+										subRules.InternalName = column.GetInternalName();
 										string relation = subRules.Relation;
 										string originalRule = rule.InternalRule;
 										// Parentheses are stripped from the front of the stored
@@ -355,7 +355,7 @@ namespace ListExport
 							// On the SP2010 family an unmatched display name is not reported as
 							// missing. The rule keeps its existing text, and no condition is built
 							// for it.
-							if (!found && this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}
@@ -437,7 +437,7 @@ namespace ListExport
 							{
 								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -445,14 +445,14 @@ namespace ListExport
 							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
-								if (string.Equals(column.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									found = true;
 									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
-										subRules.DisplayName = column.ytPx1Z();
-										subRules.InternalName = column.d6vDpZ();
+										subRules.DisplayName = column.GetDisplayName();
+										subRules.InternalName = column.GetInternalName();
 										string relation = subRules.Relation;
 										string originalRule = rule.InternalRule;
 										rule.InternalRule = rule.InternalRule.TrimStart(trimChars);
@@ -676,7 +676,7 @@ namespace ListExport
 									}
 								}
 							}
-							if (!found && this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}

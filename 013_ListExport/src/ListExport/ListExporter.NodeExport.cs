@@ -282,7 +282,7 @@ namespace ListExport
                                 KSsPu = currentList.__na125081a0ea7a5c88b26f709();
                                 strListname = currentList.__na125081a0ea7a5c88b26f709();
                                 E1WXf = currentList.__na125081a0ea7a5c88b26f709();
-                                iRmysZ = currentList.__nec6e1c77fb34b500939e1aa0();
+                                listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
                                 App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = currentList.b3xyB();
                                 App.ExportFilters.CamlRuleBuilder.VersionMode = currentList.__n44743630dc4ac83e8f128480();
                                 // CreateRootFolder is forced to true while this list is exported;
@@ -379,7 +379,7 @@ namespace ListExport
                     // objType is passed by reference with Empty as its start value, and the
                     // returned object is cast below according to the type that comes back, so the
                     // cast and the type must always match.
-                    objSearchResults = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objType);
+                    objSearchResults = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
@@ -397,7 +397,7 @@ namespace ListExport
                             // The relative path drops the web URL plus one separator character;
                             // for a web URL of 20 characters, the substring starts at index 21.
                             // When KSsPu is no longer than the web URL, the relative path is empty.
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
                         }
                         else
                         {
@@ -450,7 +450,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
 
                         }
                         else
@@ -674,7 +674,7 @@ namespace ListExport
                 }
                 // The progress value is set to 100 before Lrplb runs and before the summary and
                 // dataset files are written.
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 SaveSummaryRow();
                 SaveDataSetFile();
@@ -735,7 +735,7 @@ namespace ListExport
                     // type, it must also pass the matching object.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        objectResult = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        objectResult = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     }
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
@@ -781,7 +781,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
@@ -825,7 +825,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
@@ -1025,7 +1025,7 @@ namespace ListExport
                 {
                     du = StringTable.ReadStringAt34228Len74();
                 }
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 SaveSummaryRow();
                 SaveDataSetFile();

@@ -64,7 +64,7 @@ namespace ListExport
                     xe.hm = "";
                     xe.hn = "";
                     xe.hq = DateTime.Now;
-                    xe.VQ4KzZ++;
+                    xe.handledItemCount++;
                     xe.ih++;
                     xe.ia = ExportStrings.ђ();
 
@@ -621,14 +621,14 @@ namespace ListExport
                             List<string> columnNames = new List<string>() { ExportStrings.м(), ExportStrings.н(), ExportStrings.о() };
 
                             // create an new metadata column for the 'source path'
-                            xe.ESVwgZ = xe.MetadataFileWriter.SA5KrZ(ExportStrings.м(), ExportStrings.п(), true);
+                            xe.ESVwgZ = xe.MetadataFileWriter.AddColumn(ExportStrings.м(), ExportStrings.п(), true);
 
                             // check if the exporting actions has configured to download physical file
                             if (xe.ExportSettings.FileOptions.ExportPhysicalFile)
                             {
                                 // create a new metadata column for the 'target path'
                                 columnNames.Insert(1, ExportStrings.р());
-                                xe.KnaehZ = xe.MetadataFileWriter.SA5KrZ(ExportStrings.р(), ExportStrings.п(), true);
+                                xe.KnaehZ = xe.MetadataFileWriter.AddColumn(ExportStrings.р(), ExportStrings.п(), true);
                             }
 
                             // The header column order set here must match the order in which
@@ -740,7 +740,7 @@ namespace ListExport
                         xo.hm = "";
                         xo.hn = "";
                         xo.hq = DateTime.Now;
-                        xo.VQ4KzZ++;
+                        xo.handledItemCount++;
                         xo.ih++;
 
                         // save the file contents at the target location
@@ -829,7 +829,7 @@ namespace ListExport
                         xo.hn = ExportStrings.д();
                     }
                     // Progress is forced to 100 before the summary is written.
-                    xo.j1TU1Z = 100;
+                    xo.currentStepPercent = 100;
                     xo.ExportToFile();
                     xo.WriteSummaryRow();
                     xo.SaveReport();
@@ -1017,7 +1017,7 @@ namespace ListExport
                                 ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.С(), itemResult.__n8de5f258ea26856270be522a());
                                 // Servers older than 2010 deliver the item as an XmlNode. Newer
                                 // servers deliver separate fields and a property dictionary.
-                                if ((int)ExportConfig.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < (int)ServerVersion.SPServerVersion2010)
+                                if ((int)ExportConfig.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < (int)ServerVersion.SPServerVersion2010)
                                 {
                                     exportItem = ExportConfig.FFk8VZ((XmlNode)itemResult.yOvfbZ());
                                 }
@@ -1091,9 +1091,9 @@ namespace ListExport
                             }
 
                             // verify and print progress of exported item....
-                            if (xp.VQ4KzZ != 0 && (xp.VQ4KzZ % 100) == 0)
+                            if (xp.handledItemCount != 0 && (xp.handledItemCount % 100) == 0)
                             {
-                                ExportLogger.GetLogger().WriteToLog(ExportStrings.bxd(), ExportStrings.Л(), ExportStrings.Β() + xp.VQ4KzZ.ToString());
+                                ExportLogger.GetLogger().WriteToLog(ExportStrings.bxd(), ExportStrings.Л(), ExportStrings.Β() + xp.handledItemCount.ToString());
                             }
                         }
                     }

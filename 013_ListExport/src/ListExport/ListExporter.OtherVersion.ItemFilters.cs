@@ -63,7 +63,7 @@ namespace ListExport
                     // The GUID is wrapped in braces and the braces are then trimmed, so the
                     // directory name is the bare GUID text. The directory is created before the
                     // two RequestManager calls, which receive paths inside it.
-                    string module = System.IO.Path.Combine(qs, $"{{{item.xmaZdZ().__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
+                    string module = System.IO.Path.Combine(qs, $"{{{item.GetList().__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
 
                     if (!Directory.Exists(module))
                     {
@@ -79,8 +79,8 @@ namespace ListExport
                         Directory.CreateDirectory(item_dir);
                     }
 
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(item_dir, a.ExportStrings.aza()));
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(item_dir, a.ExportStrings.azb()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(item_dir, a.ExportStrings.aza()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(item_dir, a.ExportStrings.azb()));
                 }
                 else if (typeof(DocumentEntry).Equals(entry.GetType()))
                 {
@@ -102,8 +102,8 @@ namespace ListExport
                         Directory.CreateDirectory(library);
                     }
 
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(library, a.ExportStrings.aza()));
-                    ExportConfig.KsvQaZ().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(library, a.ExportStrings.azb()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().k05MS(Path.Combine(library, a.ExportStrings.aza()));
+                    ExportConfig.GetWeb().RequestManager.__nbe5f58fa06ddc8c1d4c1c3b6().__nab892a723897526f44f794c7(Path.Combine(library, a.ExportStrings.azb()));
                 }
 
                 #endregion
@@ -201,9 +201,9 @@ namespace ListExport
                             #endregion
                         }
 
-                        // Entries whose xmaZdZ type code is 108 always take the else branch, even
+                        // Entries whose GetList type code is 108 always take the else branch, even
                         // when UseDefaults is true.
-                        if (UseDefaults && item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                        if (UseDefaults && item.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                         {
                             if (ExportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                             {
@@ -229,14 +229,14 @@ namespace ListExport
                         }
                         else
                         {
-                            if (item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                            if (item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                             {
                                 // hk is shortened to its parent path only for the RemoveItemRow
                                 // call and is then restored. The restore must stay after the call,
                                 // because later status writes read hk.
                                 var previousLocation = hk;
                                 hk = hk.Substring(0, hk.LastIndexOf(a.ExportStrings.ι()));
-                                RemoveItemRow(item.xmaZdZ().__na125081a0ea7a5c88b26f709());
+                                RemoveItemRow(item.GetList().__na125081a0ea7a5c88b26f709());
                                 hk = previousLocation;
                             }
 
@@ -250,7 +250,7 @@ namespace ListExport
                                 lastResponse = a.ExportStrings.azg();
                                 xmw2z = AppendPathSegment(a.ExportStrings.azh(), ConditionText);
                                 bWxRE = -4;
-                                hz = a.ExportStrings.azi() + item.xmaZdZ().__na125081a0ea7a5c88b26f709() + a.ExportStrings.azj();
+                                hz = a.ExportStrings.azi() + item.GetList().__na125081a0ea7a5c88b26f709() + a.ExportStrings.azj();
                                 io = 0;
                             }
 
@@ -306,7 +306,7 @@ namespace ListExport
             }
             catch (System.Exception ex)
             {
-                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.KsvQaZ().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
             }
             finally
             {
@@ -354,7 +354,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.KsvQaZ().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
                 }
             }
             return true;
@@ -421,7 +421,7 @@ namespace ListExport
                             {
                                 if (queryString[i].Contains(rule.InternalRule.TrimEnd(charArray)))
                                 {
-                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, iRmysZ, ref IsStarted);
+                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, listColumns, ref IsStarted);
                                 }
                                 else
                                 {
@@ -438,7 +438,7 @@ namespace ListExport
                                     }
                                     condition = null;
                                     folderConditionValue = null;
-                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, iRmysZ, ref IsStarted);
+                                    c.NameNormalizer.sl(rule, ref condition, ref folderConditionValue, ref ListUrl, listColumns, ref IsStarted);
                                 }
                             }
 
@@ -491,7 +491,7 @@ namespace ListExport
                         else
                         {
                             ge = new List<c.w>();
-                            c.NameNormalizer.st(rules, ref ListUrl, iRmysZ, ref IsStarted);
+                            c.NameNormalizer.st(rules, ref ListUrl, listColumns, ref IsStarted);
                             return;
                         }
                     }
@@ -529,20 +529,20 @@ namespace ListExport
                 {
                     string queryName = string.Empty, valueToreplace = string.Empty;
                     c.NameNormalizer.sp(rule.DisplayRule, ref queryName, ref valueToreplace);
-                    // Cast throws if any element of iRmysZ is not a FieldMapping. When several
+                    // Cast throws if any element of listColumns is not a FieldMapping. When several
                     // mappings match, only the first is used.
-                    var provPropQuery = iRmysZ.Cast<FieldMapping>().Where(mapping => mapping.d9C62wZ().Equals(queryName));
+                    var provPropQuery = listColumns.Cast<FieldMapping>().Where(mapping => mapping.d9C62wZ().Equals(queryName));
                     if (provPropQuery.Count() > 0)
                     {
                         // When the mapped name equals ajr, ignoring case, the ajh token is
                         // replaced instead of the query name.
-                        if (string.Equals(provPropQuery.FirstOrDefault().d6vDpZ(), a.ExportStrings.ajr(), StringComparison.InvariantCultureIgnoreCase))
+                        if (string.Equals(provPropQuery.FirstOrDefault().GetInternalName(), a.ExportStrings.ajr(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            ListUrl = ListUrl.Replace(a.ExportStrings.ajh(), provPropQuery.FirstOrDefault().d6vDpZ());
+                            ListUrl = ListUrl.Replace(a.ExportStrings.ajh(), provPropQuery.FirstOrDefault().GetInternalName());
                         }
                         else
                         {
-                            ListUrl = ListUrl.Replace(queryName, provPropQuery.FirstOrDefault().d6vDpZ());
+                            ListUrl = ListUrl.Replace(queryName, provPropQuery.FirstOrDefault().GetInternalName());
                         }
                     }
                     else

@@ -118,15 +118,15 @@ namespace ListExport
                                     {
                                         this.pv.currentList = null;
                                         this.pv.currentList = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
-                                        this.pv.ppyWz = this.pv.currentList.KsvQaZ();
+                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
                                         this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
 
                                         __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
-                                        this.pv.currentList = folderRecord.xmaZdZ();
-                                        this.pv.ppyWz = this.pv.currentList.KsvQaZ();
+                                        this.pv.currentList = folderRecord.GetList();
+                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
                                         this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                         // This overwrites the value set just above, so KSsPu ends
                                         // up as the folder's own value.
@@ -135,15 +135,15 @@ namespace ListExport
                                     else if (objectType == RemoteObjectType.Item)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
-                                        this.pv.currentList = itemInfo.xmaZdZ();
-                                        this.pv.ppyWz = itemInfo.KsvQaZ();
+                                        this.pv.currentList = itemInfo.GetList();
+                                        this.pv.ppyWz = itemInfo.GetWeb();
                                         this.pv.KSsPu = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
-                                        this.pv.currentList = page.xmaZdZ();
-                                        this.pv.ppyWz = this.pv.currentList.KsvQaZ();
+                                        this.pv.currentList = page.GetList();
+                                        this.pv.ppyWz = this.pv.currentList.GetWeb();
                                         this.pv.KSsPu = page.__na125081a0ea7a5c88b26f709();
                                     }
                                 }
@@ -252,7 +252,7 @@ namespace ListExport
                     if (!string.IsNullOrEmpty(owner.he.FileOptions.AlternateFileName))
                     {
                         tagName = owner.he.FileOptions.AlternateFileName;
-                        tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.xmaZdZ().BYp5WZ());
+                        tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.GetList().BYp5WZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt2212Len22(), System.DateTime.Now.ToString(StringTable.ReadStringAt14974Len30()));
                         tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.he.PF7lmZ());
                         tagName = tagName.Replace(StringTable.ReadStringAt11708Len26(), sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString(StringTable.ReadStringAt14974Len30()));
@@ -451,7 +451,7 @@ namespace ListExport
             {
                 this.pk = runnerCore;
                 this.currentList = sourceList;
-                this.ppyWz = this.currentList.KsvQaZ();
+                this.ppyWz = this.currentList.GetWeb();
                 this.pj = destinationUrl;
                 this._listGuid = sourceList.__n75d6f53eed260574c386292f();
 
@@ -572,7 +572,7 @@ namespace ListExport
                         // For values below 2 the item is looked up by one value. Otherwise it is
                         // built from the fields of the result. Int32.Parse throws on text that is
                         // not a number, and that failure is recorded as status -11.
-                        if (this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
                         {
                             csomItem = this.currentList.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
                         }
@@ -611,8 +611,8 @@ namespace ListExport
                     }
 
                     // Progress is logged once every 100 counts.
-                    if (this.pk.VQ4KzZ % 100 == 0)
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.VQ4KzZ);
+                    if (this.pk.handledItemCount % 100 == 0)
+                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.handledItemCount);
 
                 }
                 catch (Exception ex)
@@ -825,7 +825,7 @@ namespace ListExport
 
                     try
                     {
-                        if (this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
                         {
                             csomItem = this.currentList.Ifpm9(itemResult.yOvfbZ());
                         }

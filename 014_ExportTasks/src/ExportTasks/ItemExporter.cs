@@ -110,7 +110,7 @@ namespace ExportTasks
 				// The time zone is loaded only once per exporter, even when both entry points run.
 				if (this.timeZoneId == -1)
 				{
-					this.timeZoneId = await this.session.KsvQaZ().__ncae9a6ca594206e1d7cf8452();
+					this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
 				}
 
 				if(settings.csg)
@@ -134,7 +134,7 @@ namespace ExportTasks
 		{
 			if (this.timeZoneId == -1)
 			{
-				this.timeZoneId = await this.session.KsvQaZ().__ncae9a6ca594206e1d7cf8452();
+				this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
 			}
 
 			ExportBatch batch = await GetVersionsAsync(session.__n75d6f53eed260574c386292f());
@@ -364,7 +364,7 @@ namespace ExportTasks
 			try
 			{
 				string itemUrl = (await session.__n3a21fcf66279c01ec0056d00());
-				string listUrl = (await session.xmaZdZ().__n3a21fcf66279c01ec0056d00());
+				string listUrl = (await session.GetList().__n3a21fcf66279c01ec0056d00());
 				// Strips the list URL so only the path inside the list remains.
 				string relativePath = itemUrl.Replace(listUrl, "").Trim('/');
 
@@ -403,12 +403,12 @@ namespace ExportTasks
 			{
 				using (var lists = new Pelvera.SharePoint.Core.ListManagement.Lists(version))
 				{
-					lists.Url = string.Concat(session.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
+					lists.Url = string.Concat(session.GetList().GetWeb().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
 
 					#region "-- Get File Version From Server --"
-					if(session.xmaZdZ() != null)
+					if(session.GetList() != null)
 					{
-						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), listUrl, StringTable.ReadText006());
+						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, StringTable.ReadText006());
 
 						foreach (XmlElement versionElement in versionNodes.ChildNodes)
 						{
@@ -423,7 +423,7 @@ namespace ExportTasks
 						}
 
 						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.xmaZdZ().BYp5WZ(), StringTable.DecodeAt2422Len46());
+							StringTable.ReadText010(), session.GetList().BYp5WZ(), StringTable.DecodeAt2422Len46());
 
 						// Columns are fetched in parallel, up to twice the processor count, each
 						// with its own server call.
@@ -438,7 +438,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
+					StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
 			}
 
 			return batch;
@@ -451,20 +451,20 @@ namespace ExportTasks
 		void AddColumnVersions(Pelvera.SharePoint.Core.ListManagement.Lists lists, XmlNode versionNodes, string listUrl, ExportBatch batch, FieldKey column)
 		{
 			// The date column is already added by AddDateFieldAsync and is skipped here.
-			if (column.d6vDpZ() == StringTable.ReadText003())
+			if (column.GetInternalName() == StringTable.ReadText003())
 			{
 				return;
 			}
 
 			try
 			{
-				string fieldAttribute = column.d6vDpZ();
+				string fieldAttribute = column.GetInternalName();
 				if (fieldAttribute == StringTable.ReadText004())
 				{
 					fieldAttribute = StringTable.ReadText005();
 				}
 
-				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
+				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
 				if (fieldVersions == null)
 				{
 					return;
@@ -485,7 +485,7 @@ namespace ExportTasks
 					catch (Exception ex)
 					{
 						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.xmaZdZ().BYp5WZ(), column.ytPx1Z(), ex.Message);
+							StringTable.ReadText010(), session.GetList().BYp5WZ(), column.GetDisplayName(), ex.Message);
 					}
 
 					// Advanced for every file version; AddVersionFieldAsync decrements it when the
@@ -498,19 +498,19 @@ namespace ExportTasks
 			catch (SoapException ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.ytPx1Z(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(ex.Detail != null ? ex.Detail.OuterXml : string.Empty), ex.Message);
 			}
 			catch (Exception ex)
 			{
 				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.ytPx1Z(), ex.Message);
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
 
 				if (ex.InnerException != null)
 				{
 					var innerException = ex.InnerException;
 					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.ytPx1Z(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(innerException?.Message ?? StringTable.ReadText014()));
 				}
 			}
@@ -532,13 +532,13 @@ namespace ExportTasks
 				}
 
 				#region "-- Conversion FileModified Time To UTC Time --"
-				TimeZoneInfo timeZone = await session.xmaZdZ().KsvQaZ().b3xyB();
+				TimeZoneInfo timeZone = await session.GetList().GetWeb().b3xyB();
 
 				// Falls back to a system zone whose display name equals the site's zone name,
 				// ignoring case. With no match the date is written unconverted.
 				if (timeZone == null)
 				{
-					string timeZoneName = await session.xmaZdZ().KsvQaZ().nhBibZ();
+					string timeZoneName = await session.GetList().GetWeb().nhBibZ();
 					System.Collections.ObjectModel.ReadOnlyCollection<TimeZoneInfo> systemTimeZones = TimeZoneInfo.GetSystemTimeZones();
 					if (!string.IsNullOrWhiteSpace(timeZoneName))
 					{
@@ -602,7 +602,7 @@ namespace ExportTasks
 			{
 				var record = new ExportedFileInfo();
 
-				record.ServerUrl = fieldKey.d6vDpZ();
+				record.ServerUrl = fieldKey.GetInternalName();
 
 				if (versionElement.Attributes[StringTable.ReadText003()] != null)
 				{
@@ -634,10 +634,10 @@ namespace ExportTasks
 								{
 									if (fieldVersion.Attributes[fieldAttribute] != null)
 									{
-										var timeZone = await session.xmaZdZ().KsvQaZ().b3xyB();
+										var timeZone = await session.GetList().GetWeb().b3xyB();
 
 										#region "-- Conversion FileModified Time To UTC Time --"
-										var timeZoneName = await session.xmaZdZ().KsvQaZ().nhBibZ();
+										var timeZoneName = await session.GetList().GetWeb().nhBibZ();
 
 										record.FolderName = MetadataResolver.Create(fieldKey, fieldVersion.Attributes[fieldAttribute].Value, timeZoneId, timeZone,
 											timeZoneName, exporter.IdByTitle, exporter.ItemsById, exportTask.LogId).Resolve();
@@ -690,7 +690,7 @@ namespace ExportTasks
 				this.spreadsheetWriter = new SpreadsheetWriter2(metadataFile);
 
 				this.metadataWriter = ExportSession.lq(metadataFile, SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat, spreadsheetWriter, exportTask.ItemName,
-					exportTask.Item.xmaZdZ());
+					exportTask.Item.GetList());
 			}
 			catch (Exception ex)
 			{
@@ -744,7 +744,7 @@ namespace ExportTasks
 				{
 					if (field.__n78998f793778bde12540f073() == StringTable.α())
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (titleFormat != null && !string.IsNullOrEmpty(titleFormat.customFormat))
 						{
 							// An unmatched title gives a default entry, which is passed on as it
@@ -757,11 +757,11 @@ namespace ExportTasks
 							result = valueText;
 						}
 					}
-					else if (string.Equals(field.d6vDpZ(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase)
-						|| string.Equals(field.d6vDpZ(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
+					else if (string.Equals(field.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase)
+						|| string.Equals(field.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
 						|| field.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (dateFormat != null && !string.IsNullOrEmpty(dateFormat.customFormat))
 						{
 							DateTime dateValue = DateTime.MinValue;
@@ -782,7 +782,7 @@ namespace ExportTasks
 					{
 						try
 						{
-							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 							if (lookupFormat != null && !string.IsNullOrEmpty(lookupFormat.customFormat))
 							{
 								string[] values = MetadataResolver.SplitValues(valueText);
@@ -818,7 +818,7 @@ namespace ExportTasks
 					}
 					else if (field.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (choiceFormat != null && !string.IsNullOrEmpty(choiceFormat.customFormat))
 						{
 							string[] choices = valueText.Split(',');
@@ -850,7 +850,7 @@ namespace ExportTasks
 					else
 					{
 						MetadataResolver resolver = MetadataResolver.Create(field, result, timeZoneId, null, string.Empty, null, null, exportTask.LogId);
-						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
 						if (customFormat != null && !string.IsNullOrEmpty(customFormat.customFormat))
 						{
 							result = resolver.ResolveWithFormat(customFormat);
@@ -1017,24 +1017,24 @@ namespace ExportTasks
 						{
 							// The permission column is held back from formatting and written after
 							// the loop, together with the value looked up from the content items.
-							if (string.Equals(StringTable.ReadText299(), fieldEntry.Key.d6vDpZ(), StringComparison.InvariantCultureIgnoreCase))
+							if (string.Equals(StringTable.ReadText299(), fieldEntry.Key.GetInternalName(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								permissionName = fieldEntry.Value.ValueText;
 								continue;
 							}
 
 							var formattedValue = FormatFieldValue(fieldEntry.Key, fieldEntry.Value);
-							fields.Add(fieldEntry.Key.d6vDpZ(), formattedValue);
+							fields.Add(fieldEntry.Key.GetInternalName(), formattedValue);
 						}
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.xmaZdZ().BYp5WZ(), fieldEntry.Key.d6vDpZ(), session.__n75d6f53eed260574c386292f(),
+						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
 							ex.Message);
 					}
 				}
 
-				var contentItems = await session.xmaZdZ().__nbdad10256f4eaa36bf307de3();
+				var contentItems = await session.GetList().__nbdad10256f4eaa36bf307de3();
 
 				if (!string.IsNullOrEmpty(permissionName))
 				{

@@ -33,7 +33,7 @@ namespace ExportTasks
 			try
 			{
 				string str = await currentList.__n3a21fcf66279c01ec0056d00();
-				Uri baseUri = new Uri(currentList.KsvQaZ().__n35486bd99d56c30be7b46863());
+				Uri baseUri = new Uri(currentList.GetWeb().__n35486bd99d56c30be7b46863());
 				Uri uri = new Uri(baseUri, str);
 				// The decoded URL is the key for Rows.Find, so the encoded and decoded forms of
 				// one URL map to the same row.
@@ -56,23 +56,23 @@ namespace ExportTasks
 						default:
 							foreach (ExportApi.ExportContext2 item5 in list)
 							{
-								yd.csc.Rows.Add(text3, item5.ytPx1Z(), item5.__n78998f793778bde12540f073(), true);
+								yd.csc.Rows.Add(text3, item5.GetDisplayName(), item5.__n78998f793778bde12540f073(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.SelectedColumns:
 							// A field is kept if it is a selected name and passes the visibility
 							// check, or if its internal name equals ReadText299.
 							foreach (ExportApi.ExportContext2 item6 in from x in list
-							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.ytPx1Z()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.d6vDpZ() == StringTable.ReadText299()
+							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.GetDisplayName()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
 								if (item6 is null)
 								{
-									yd.csc.Rows.Add(text3, item6.d6vDpZ(), StringTable.ReadText289(), false);
+									yd.csc.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
 								}
 								else
 								{
-									yd.csc.Rows.Add(text3, item6.ytPx1Z(), item6.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item6.GetDisplayName(), item6.__n78998f793778bde12540f073(), true);
 								}
 							}
 							break;
@@ -80,10 +80,10 @@ namespace ExportTasks
 							// The visibility filter is applied, but the field matching ReadText299
 							// is always kept.
 							foreach (ExportApi.ExportContext2 item7 in from x in list
-							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.d6vDpZ() == StringTable.ReadText299()
+							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
-								yd.csc.Rows.Add(text3, item7.ytPx1Z(), item7.__n78998f793778bde12540f073(), true);
+								yd.csc.Rows.Add(text3, item7.GetDisplayName(), item7.__n78998f793778bde12540f073(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.CustomColumns:
@@ -91,11 +91,11 @@ namespace ExportTasks
 							{
 								if (!item8.__n0d854899206c6f0fc274e1f1() && (!(item8.__n78998f793778bde12540f073() != StringTable.ReadText290()) || !item8.__n9b0c9453e3f0e04cee73e708()))
 								{
-									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
 								}
-								else if (string.Equals(item8.d6vDpZ(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
+								else if (string.Equals(item8.GetInternalName(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
 								}
 							}
 							break;
@@ -103,7 +103,7 @@ namespace ExportTasks
 					}
 					foreach (ExportApi.ExportContext2 item9 in list)
 					{
-						yd.shqTH.Rows.Add(text3, item9.ytPx1Z(), item9.__n78998f793778bde12540f073());
+						yd.shqTH.Rows.Add(text3, item9.GetDisplayName(), item9.__n78998f793778bde12540f073());
 					}
 					// Each configured filter field with no list field of the same display name
 					// (ignoring case) is recorded in cse.
@@ -114,7 +114,7 @@ namespace ExportTasks
 							bool flag = false;
 							foreach (ExportApi.ExportContext2 item10 in list)
 							{
-								if (string.Equals(item10.ytPx1Z(), current2.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+								if (string.Equals(item10.GetDisplayName(), current2.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									flag = true;
 								}

@@ -102,8 +102,8 @@ Public Class RecordSearchForm
         displayName = fieldKey
 
         For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In _bdcField.__ne076367b87d8001260849ec1().__nec6e1c77fb34b500939e1aa0()
-            If fieldKey.Equals(mapping.d6vDpZ()) Then
-                displayName = mapping.ytPx1Z()
+            If fieldKey.Equals(mapping.GetInternalName()) Then
+                displayName = mapping.GetDisplayName()
                 Exit For
             End If
         Next
@@ -176,7 +176,7 @@ Public Class RecordSearchForm
                 ' SearchListItemInBdc. For example, "Customer Name" becomes "Customer+Name".
                 Dim fieldKey As String = System.Web.HttpUtility.UrlEncode(_bdcField.__nfe992a2d57fd59caf07fdf47())
                 If (_bdcField.__nc312caf21eec4c970d231878().ContainsKey(fieldKey)) Then
-                    selectedFieldTitle = _bdcField.ytPx1Z()
+                    selectedFieldTitle = _bdcField.GetDisplayName()
                     Dim binding As String
                     Dim mappedFieldKey As String = _bdcField.__nc312caf21eec4c970d231878()(fieldKey)
                     binding = GetFieldDisplayName(mappedFieldKey)
@@ -229,7 +229,7 @@ Public Class RecordSearchForm
                     For Each se As Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SecondaryBdcDetails In list.SecondaryBdcValues
                         encodedFieldName = System.Web.HttpUtility.UrlEncode(se.SecondaryBdcFieldName)
                         If _bdcField.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
-                            selectedFieldTitle = _bdcField.ytPx1Z()
+                            selectedFieldTitle = _bdcField.GetDisplayName()
                             valueToBind = _bdcField.__nc312caf21eec4c970d231878()(encodedFieldName)
                             Dim bindingValue As String = GetFieldDisplayName(valueToBind)
                             Me.AddColumnToDataGrid(BDCRecordsDatagridView, bindingValue, bindingValue)
@@ -264,7 +264,7 @@ Public Class RecordSearchForm
                     newRow.Tag = list.EncodedPropertyFieldKey
 
                     If BDCRecordsDatagridView.InvokeRequired Then
-                        __ne731725b715cfff53ae3cbb0.ControlInvoker.BPB1nZ(BDCRecordsDatagridView, newRow)
+                        __ne731725b715cfff53ae3cbb0.ControlInvoker.AppendRow(BDCRecordsDatagridView, newRow)
                     Else
                         BDCRecordsDatagridView.Rows.Add(newRow)
                     End If

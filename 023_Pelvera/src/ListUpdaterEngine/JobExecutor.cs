@@ -62,7 +62,7 @@ namespace ListUpdaterEngine
                             break;
                         case SystemUserUpdateOptions.Specific:
                             this.fa = this.fl.Metadata.FolderCreatedBy;
-                            this.ey = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
+                            this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
                             // Convert.ToInt32 throws on text that is not a number. No catch
                             // surrounds this method, so such a value stops the whole folder
                             // update.
@@ -87,7 +87,7 @@ namespace ListUpdaterEngine
                                 {
                                     errorMessage = u.aaq() + this.fl.Metadata.FolderCreatedBy + u.aar();
                                 }
-                                this.ey = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                                 if (userID <= 0)
                                 {
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
                         // non-empty, and eg stays false, so the mapping fallbacks below still run.
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.ey = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderCreatedBy, UserIDQueryType.LoginName);
+                            this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderCreatedBy, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
@@ -157,7 +157,7 @@ namespace ListUpdaterEngine
                             {
                                 // A matched mapping triggers a lookup of destinationAccount.
                                 // Whatever that returns becomes userID.
-                                this.ey = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                             }
                             // If nothing matched, userID is whatever remained from the last
@@ -203,7 +203,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(destinationUser))
                             {
-                                this.ey = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                             }
                             if (userID <= 0)
@@ -217,7 +217,7 @@ namespace ListUpdaterEngine
                     // reported.
                     this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, errorMessage);
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
-                    if (folder.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         FieldDefinition createdByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.έ());
                         // Both halves of this condition reduce to userID >= 0, so errorMessage has
@@ -231,7 +231,7 @@ namespace ListUpdaterEngine
                         }
                     }
                 }
-                // Modified By repeats the Created By flow using Lg3ShZ and ez. It also accepts
+                // Modified By repeats the Created By flow using modifiedByAccount and ez. It also accepts
                 // IncludeRunasAccount, which takes its login from the folder itself.
                 if (this.fl.Metadata.ImportFolderModifiedBy)
                 {
@@ -243,15 +243,15 @@ namespace ListUpdaterEngine
                     switch (this.fl.Metadata.FolderModifiedByOptions)
                     {
                         case SystemUserUpdateOptions.UseNull:
-                            this.Lg3ShZ = "";
+                            this.modifiedByAccount = "";
                             break;
                         case SystemUserUpdateOptions.Specific:
-                            this.Lg3ShZ = this.fl.Metadata.FolderModifiedBy;
-                            this.ez = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.Lg3ShZ, UserIDQueryType.LoginName);
+                            this.modifiedByAccount = this.fl.Metadata.FolderModifiedBy;
+                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.Lg3ShZ);
+                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -260,29 +260,29 @@ namespace ListUpdaterEngine
                             {
                                 if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderModifiedBy))
                                 {
-                                    this.Lg3ShZ = this.fe[this.fl.Metadata.FolderModifiedBy].ToString();
+                                    this.modifiedByAccount = this.fe[this.fl.Metadata.FolderModifiedBy].ToString();
                                 }
                                 else
                                 {
                                     errorMessage = u.aaq() + this.fl.Metadata.FolderModifiedBy + u.aar();
                                 }
-                                this.ez = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.Lg3ShZ, UserIDQueryType.LoginName);
+                                this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ez);
                                 if (userID <= 0)
                                 {
-                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.Lg3ShZ);
+                                    errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
                                     break;
                                 }
                                 break;
                             }
                             break;
                         case SystemUserUpdateOptions.IncludeRunasAccount:
-                            this.Lg3ShZ = folder.__n8656618e6938e81df7f94dcc();
-                            this.ez = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.Lg3ShZ, UserIDQueryType.LoginName);
+                            this.modifiedByAccount = folder.__n8656618e6938e81df7f94dcc();
+                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
-                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.Lg3ShZ);
+                                errorMessage = u.akc() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75((object)this.modifiedByAccount);
                                 break;
                             }
                             break;
@@ -290,12 +290,12 @@ namespace ListUpdaterEngine
                             errorMessage = u.ajw() + this.fl.Metadata.FolderModifiedByOptions.ToString() + u.akd();
                             break;
                     }
-                    sourceUser = this.Lg3ShZ;
+                    sourceUser = this.modifiedByAccount;
                     if (!(string.IsNullOrEmpty(errorMessage) || this.dv == null || this.ZLQ3L != u.ua()))
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.ez = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderModifiedBy, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderModifiedBy, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -331,7 +331,7 @@ namespace ListUpdaterEngine
                             // Unlike Created By, this lookup always runs. When no user mapping
                             // matched, it looks up an empty string, and that result replaces
                             // userID.
-                            this.ez = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
                             }
                             // This lookup runs even when no domain matched, so destinationUser may
                             // be empty. The result replaces userID.
-                            this.ez = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
                     }
                     this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, errorMessage);
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
-                    if (folder.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                    if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
                         FieldDefinition modifiedByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.ΰ());
                         if ((string.IsNullOrEmpty(errorMessage) && userID >= 0) || userID >= 0)
@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    isContentTypeField = this.fw.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ());
+                    isContentTypeField = this.fw.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName());
                 }
                 bool choiceValuesHandled = false;
                 // For choice-type fields already tracked in fp.awe, each new non-blank value from
@@ -439,7 +439,7 @@ namespace ListUpdaterEngine
                         if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.GetDefaultValue() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
                         {
                             requiredValueMissing = true;
-                            messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());
+                            messages.AppendLine(u.zh() + field.GetDisplayName() + u.ajt());
                         }
                         choiceValuesHandled = true;
                     }
@@ -457,7 +457,7 @@ namespace ListUpdaterEngine
                             if ((isRequired && (field.GetDefaultValue() == string.Empty)) && (fieldValue == string.Empty))
                             {
                                 requiredValueMissing = true;
-                                messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());
+                                messages.AppendLine(u.zh() + field.GetDisplayName() + u.ajt());
                             }
                         }
                     }
@@ -546,7 +546,7 @@ namespace ListUpdaterEngine
                 {
                     // This runs in finally, so it overrides the false set in catch. A content type
                     // chosen before the exception can still give true.
-                    result = ((contentType != null) && contentType.xRXJGZ.StartsWith(u.ajr(), StringComparison.InvariantCultureIgnoreCase));
+                    result = ((contentType != null) && contentType.Id.StartsWith(u.ajr(), StringComparison.InvariantCultureIgnoreCase));
                 }
             }
             return result;
@@ -603,13 +603,13 @@ namespace ListUpdaterEngine
                         // ku evaluates the u.ajf() template function against row fe and returns
                         // extra detail in _FunctionerrorMessage, which this overload does not report.
                         string functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
-                        this.rZnm3Z(functionContentType, ContentTypeSource.Function);
-                        this.fd = this.dNslmZ(file, functionContentType);
+                        this.AddContentTypeSource(functionContentType, ContentTypeSource.Function);
+                        this.fd = this.ApplyContentType(file, functionContentType);
                         break;
 
                     case ContentTypeOptions.Specific:
-                        this.rZnm3Z(this.fl.Metadata.FileContentType, ContentTypeSource.Specific);
-                        this.fd = this.dNslmZ(file, this.fl.Metadata.FileContentType);
+                        this.AddContentTypeSource(this.fl.Metadata.FileContentType, ContentTypeSource.Specific);
+                        this.fd = this.ApplyContentType(file, this.fl.Metadata.FileContentType);
                         break;
 
                     case ContentTypeOptions.LookupRowColumnValue:
@@ -619,8 +619,8 @@ namespace ListUpdaterEngine
                             if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileContentType))
                             {
                                 lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
-                                this.rZnm3Z(lookupContentType, ContentTypeSource.LookupFile);
-                                this.fd = this.dNslmZ(file, lookupContentType);
+                                this.AddContentTypeSource(lookupContentType, ContentTypeSource.LookupFile);
+                                this.fd = this.ApplyContentType(file, lookupContentType);
                             }
                             else
                             {
@@ -650,8 +650,8 @@ namespace ListUpdaterEngine
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         string alternateContentType = this.dv.MetadataSettings.AlternateFileContentType;
-                        this.rZnm3Z(alternateContentType, ContentTypeSource.LookupFile);
-                        this.fd = this.dNslmZ(file, alternateContentType);
+                        this.AddContentTypeSource(alternateContentType, ContentTypeSource.LookupFile);
+                        this.fd = this.ApplyContentType(file, alternateContentType);
                         // When the alternate applies cleanly, fd is empty, so this adds the
                         // substitution note. When it also fails, only the alternate's error is
                         // kept.
@@ -695,16 +695,16 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.Specific:
-                            this.rZnm3Z(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
-                            this.fd = this.dNslmZ(item, this.fl.Metadata.FolderContentType, isFolder);
+                            this.AddContentTypeSource(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
+                            this.fd = this.ApplyContentType(item, this.fl.Metadata.FolderContentType, isFolder);
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
                             functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
-                            this.rZnm3Z(functionContentType, ContentTypeSource.Function);
-                            this.fd = this.dNslmZ(item, functionContentType, isFolder);
+                            this.AddContentTypeSource(functionContentType, ContentTypeSource.Function);
+                            this.fd = this.ApplyContentType(item, functionContentType, isFolder);
                             // Adds the template function's detail (_FunctionerrorMessage) to the message using
-                            // the u.ajg() format. This also happens when dNslmZ succeeded.
+                            // the u.ajg() format. This also happens when ApplyContentType succeeded.
                             this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                             break;
 
@@ -714,8 +714,8 @@ namespace ListUpdaterEngine
                                 if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
                                 {
                                     this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
-                                    this.rZnm3Z(this.fc, ContentTypeSource.LookupFile);
-                                    this.fd = this.dNslmZ(item, this.fc, isFolder);
+                                    this.AddContentTypeSource(this.fc, ContentTypeSource.LookupFile);
+                                    this.fd = this.ApplyContentType(item, this.fc, isFolder);
                                 }
                                 else
                                 {
@@ -736,8 +736,8 @@ namespace ListUpdaterEngine
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
                             string alternateContentType = this.dv.MetadataSettings.AlternateFolderContentType;
-                            this.rZnm3Z(alternateContentType, ContentTypeSource.LookupFile);
-                            this.fd = this.dNslmZ(item, alternateContentType, isFolder);
+                            this.AddContentTypeSource(alternateContentType, ContentTypeSource.LookupFile);
+                            this.fd = this.ApplyContentType(item, alternateContentType, isFolder);
                             if (string.IsNullOrEmpty(this.fd))
                             {
                                 this.fd = this.fd + u.ajj() + this.dv.MetadataSettings.AlternateFolderContentType + u.ajk();
@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    // The file branch does not call rZnm3Z before dNslmZ, unlike the folder
+                    // The file branch does not call AddContentTypeSource before ApplyContentType, unlike the folder
                     // branch, and it has no default case. An unknown option therefore leaves fd as
                     // it was.
                     switch (this.fl.Metadata.FileContentTypeOption)
@@ -766,11 +766,11 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.Specific:
-                            this.fd = this.dNslmZ(item, this.fl.Metadata.FileContentType, isFolder);
+                            this.fd = this.ApplyContentType(item, this.fl.Metadata.FileContentType, isFolder);
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
-                            this.fd = this.dNslmZ(item, this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage), isFolder);
+                            this.fd = this.ApplyContentType(item, this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage), isFolder);
                             this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                             break;
 
@@ -780,7 +780,7 @@ namespace ListUpdaterEngine
                                 // There is no check that the column exists. A missing column
                                 // throws, and the exception is only logged.
                                 string lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
-                                this.fd = this.dNslmZ(item, lookupContentType, isFolder);
+                                this.fd = this.ApplyContentType(item, lookupContentType, isFolder);
                             }
                             else if (((this.fq.__nbdad10256f4eaa36bf307de3() != null) && (this.fq.__nbdad10256f4eaa36bf307de3().Count > 0)))
                             {
@@ -797,8 +797,8 @@ namespace ListUpdaterEngine
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFileContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
                             string alternateContentType = this.dv.MetadataSettings.AlternateFileContentType;
-                            this.rZnm3Z(alternateContentType, ContentTypeSource.LookupFile);
-                            this.fd = this.dNslmZ(item, alternateContentType, isFolder);
+                            this.AddContentTypeSource(alternateContentType, ContentTypeSource.LookupFile);
+                            this.fd = this.ApplyContentType(item, alternateContentType, isFolder);
                             if (string.IsNullOrEmpty(this.fd))
                             {
                                 this.fd = this.fd + u.ajj() + this.dv.MetadataSettings.AlternateFileContentType + u.ajk();
@@ -836,14 +836,14 @@ namespace ListUpdaterEngine
                         break;
 
                     case ContentTypeOptions.Specific:
-                        this.rZnm3Z(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
-                        this.fd = this.dNslmZ(folder, this.fl.Metadata.FolderContentType);
+                        this.AddContentTypeSource(this.fl.Metadata.FolderContentType, ContentTypeSource.Specific);
+                        this.fd = this.ApplyContentType(folder, this.fl.Metadata.FolderContentType);
                         break;
 
                     case ContentTypeOptions.UseTemplateProperty:
                         functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
-                        this.rZnm3Z(functionContentType, ContentTypeSource.Function);
-                        this.fd = this.dNslmZ(folder, functionContentType);
+                        this.AddContentTypeSource(functionContentType, ContentTypeSource.Function);
+                        this.fd = this.ApplyContentType(folder, functionContentType);
                         this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                         break;
 
@@ -853,8 +853,8 @@ namespace ListUpdaterEngine
                             if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
                             {
                                 this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
-                                this.rZnm3Z(this.fc, ContentTypeSource.LookupFile);
-                                this.fd = this.dNslmZ(folder, this.fc);
+                                this.AddContentTypeSource(this.fc, ContentTypeSource.LookupFile);
+                                this.fd = this.ApplyContentType(folder, this.fc);
                             }
                             else
                             {
@@ -876,8 +876,8 @@ namespace ListUpdaterEngine
                     if (!string.Equals(this.dv.MetadataSettings.AlternateFolderContentType, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         string alternateContentType = this.dv.MetadataSettings.AlternateFolderContentType;
-                        this.rZnm3Z(alternateContentType, ContentTypeSource.Specific);
-                        this.fd = this.dNslmZ(folder, alternateContentType);
+                        this.AddContentTypeSource(alternateContentType, ContentTypeSource.Specific);
+                        this.fd = this.ApplyContentType(folder, alternateContentType);
                         if (string.IsNullOrEmpty(this.fd))
                         {
                             this.fd = this.fd + u.ajj() + this.dv.MetadataSettings.AlternateFolderContentType + u.ajk();

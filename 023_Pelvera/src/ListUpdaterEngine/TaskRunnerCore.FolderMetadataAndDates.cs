@@ -72,7 +72,7 @@ namespace ListUpdaterEngine
 				if (hi && it != null)
 				{
 					string value = string.Empty;
-					value = PZzPXZ(e, it, out hh);
+					value = ApplyLookupRow(e, it, out hh);
 					MetadataValidationMessage = lf(MetadataValidationMessage, value);
 					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
@@ -292,14 +292,14 @@ namespace ListUpdaterEngine
 						// set, has no default, is not already mapped in gs.bbn and its value on
 						// the item is empty. Each missing attribute sets hh, which makes mt reject
 						// the item.
-						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
+						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.GetInternalName()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.GetInternalName()))
 						{
 							hh = true;
 							if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))
 							{
 								MetadataValidationMessage += b.y.aay();
 							}
-							MetadataValidationMessage = MetadataValidationMessage + b.y.adk() + value.ytPx1Z() + b.y.agq();
+							MetadataValidationMessage = MetadataValidationMessage + b.y.adk() + value.GetDisplayName() + b.y.agq();
 							ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 						}
 					}
@@ -506,7 +506,7 @@ namespace ListUpdaterEngine
 						result += b.y.aga();
 					}
 					text = b.y.agb() + by;
-					e.__n1c6492379ec0332392778fe9(h.d6vDpZ(), text);
+					e.__n1c6492379ec0332392778fe9(h.GetInternalName(), text);
 				}
 				else
 				{
@@ -516,15 +516,15 @@ namespace ListUpdaterEngine
 						// For the listed types the date kind is marked Local before conversion.
 						if (arg == b.y.agc() || arg == b.y.agd() || arg == b.y.age())
 						{
-							e.__na8e3d726f580eb7071e9ef5a(h.d6vDpZ(), DateTimeKind.Local);
+							e.__na8e3d726f580eb7071e9ef5a(h.GetInternalName(), DateTimeKind.Local);
 						}
 						else if (arg == b.y.agf())
 						{
-							e.N3MyoZ(h.d6vDpZ());
+							e.N3MyoZ(h.GetInternalName());
 						}
 					}
 					result = h.GetCompiledValue(@as, ref by, ref text, false);
-					e.__n0dbb4f2970696647f5a04bd4(h.d6vDpZ(), by);
+					e.__n0dbb4f2970696647f5a04bd4(h.GetInternalName(), by);
 				}
 			}
 			catch (Exception ex)
@@ -706,7 +706,7 @@ namespace ListUpdaterEngine
 					}
 					// Attribute-kind toggling around the write means an explicit value is stored
 					// as Unspecified and a rule date as Utc; gr is always left in Utc.
-					if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
 						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
@@ -884,7 +884,7 @@ namespace ListUpdaterEngine
 							hl = true;
 						}
 					}
-					if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
 						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute2 = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)

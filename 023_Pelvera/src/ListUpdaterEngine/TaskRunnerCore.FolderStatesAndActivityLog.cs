@@ -127,9 +127,9 @@ namespace ListUpdaterEngine
             }
             else
             {
-                // The direct path runs only when this check on the source's KsvQaZ() object
+                // The direct path runs only when this check on the source's GetWeb() object
                 // returns true.
-                if (exportSource.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                if (exportSource.GetWeb().__n3bb7b983834f2523ff7a01f9())
                 {
                     this.UpdateFolderItemMetadata(exportSource);
                 }
@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
                     {
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
-                        ClientContext folderClientContext = exportSource.KsvQaZ().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.KsvQaZ().__n35486bd99d56c30be7b46863());
+                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().__n35486bd99d56c30be7b46863());
                         string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
                         // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.
@@ -650,12 +650,12 @@ namespace ListUpdaterEngine
             {
                 // activityLogPath is joined to the subpath by plain string concatenation, so it
                 // must already end with a path separator if the subpath does not begin with one.
-                this.vnGfXZ = activityLogPath + Pelvera.DocKIT.CollectorRuntimes.ErrorLogPath;
+                this.taskLogFolder = activityLogPath + Pelvera.DocKIT.CollectorRuntimes.ErrorLogPath;
                 // ft is set here but is not used anywhere else in this method.
                 ft =activityLogPath + Pelvera.DocKIT.CollectorRuntimes.TaskLogPath;
-                if (!System.IO.Directory.Exists(this.vnGfXZ))
+                if (!System.IO.Directory.Exists(this.taskLogFolder))
                 {
-                    System.IO.Directory.CreateDirectory(this.vnGfXZ);
+                    System.IO.Directory.CreateDirectory(this.taskLogFolder);
                 }
 
                 // An empty JetTextDelimiter falls back to a tab; the writers below repeat the same
@@ -668,7 +668,7 @@ namespace ListUpdaterEngine
                 
                 // append is false, so each call overwrites any existing log from an earlier run.
                 // Files are written as UTF-16 (Encoding.Unicode).
-                iw = new System.IO.StreamWriter(this.vnGfXZ + "TaskLog.txt", false, System.Text.Encoding.Unicode);
+                iw = new System.IO.StreamWriter(this.taskLogFolder + "TaskLog.txt", false, System.Text.Encoding.Unicode);
                 // The header column order must match the order of values written by WriteData and
                 // WriteError.
                 iw.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ChronologicalSequenceNo)
@@ -682,7 +682,7 @@ namespace ListUpdaterEngine
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.AttemptNo)
                     );
                 iw.Flush();
-                ix = new System.IO.StreamWriter(this.vnGfXZ + "ErrorLog.txt", false, System.Text.Encoding.Unicode);
+                ix = new System.IO.StreamWriter(this.taskLogFolder + "ErrorLog.txt", false, System.Text.Encoding.Unicode);
                 ix.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ChronologicalSequenceNo)
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.Task)
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.DateTimeStamp)
@@ -694,7 +694,7 @@ namespace ListUpdaterEngine
                     + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.AttemptNo)
                     );
                 ix.Flush();
-                iy = new System.IO.StreamWriter(this.vnGfXZ + "Dlm.txt", false, System.Text.Encoding.Unicode);
+                iy = new System.IO.StreamWriter(this.taskLogFolder + "Dlm.txt", false, System.Text.Encoding.Unicode);
                 // Dlm.txt gets no header now because its columns depend on the first DataRow;
                 // WriteDlm writes the header while ja is true.
                 this.ja = true; // header of dlm.txt is written with the first record
@@ -959,7 +959,7 @@ namespace ListUpdaterEngine
             // the start time, which is written in every log row.
             this.SYKVk = 0;
             this.jq = 0;
-            VQ4KzZ = 0;
+            handledItemCount = 0;
             WgTMFZ = 0;
             this.jx = 0;
             this.jy = 0;
@@ -996,10 +996,10 @@ namespace ListUpdaterEngine
 
                 if (this.kg)
                 {
-                    // Progress is the current batch index ke times NEChGZ plus the share of j1TU1Z
+                    // Progress is the current batch index ke times percentPerStep plus the share of currentStepPercent
                     // over kf. kf of 0 gives infinity or NaN, and the (int) cast below then gives
                     // an undefined value.
-                    this.Wu0LBZ = (Convert.ToDouble(this.NEChGZ) * this.ke) + ((double)this.j1TU1Z / (double)this.kf);
+                    this.Wu0LBZ = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this.kf);
                 }
 
                 string nextPercentage = this.kf.ToString();
@@ -1007,7 +1007,7 @@ namespace ListUpdaterEngine
                 // The batch number is shown as ke + 1, so the first batch (ke = 0) reads as 1.
                 string percentageStatus = String.Format(Queries.BatchStatus, (this.ke + 1).ToString(), this.kf.ToString());
 
-                string successTextInfo = String.Format(Queries.ExportTraceText, VQ4KzZ.ToString(), jz.ToString());
+                string successTextInfo = String.Format(Queries.ExportTraceText, handledItemCount.ToString(), jz.ToString());
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
                 string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
 
@@ -1045,7 +1045,7 @@ namespace ListUpdaterEngine
                         // set only in this branch.
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
-                            jo = this.gr.KsvQaZ().__n35486bd99d56c30be7b46863();
+                            jo = this.gr.GetWeb().__n35486bd99d56c30be7b46863();
                             jp = this.gr.BYp5WZ();
                             jn = this.gr.__nb51a80b70327edd44be69cbd().ToString();
                         }
@@ -1140,7 +1140,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return KBiSCZ;
+                return logDataSet;
             }
         }
 
@@ -1151,14 +1151,14 @@ namespace ListUpdaterEngine
         {
             // Creates a new LibrarySettings object on each call and copies its parts into separate
             // fields, so those fields refer to this new object's members.
-            KBiSCZ = new LibrarySettings();
-            this.je = KBiSCZ.ExportLibraryPair;
+            logDataSet = new LibrarySettings();
+            this.je = logDataSet.ExportLibraryPair;
 
-            Q1G7D = KBiSCZ.Library;
-            UwP4Y = KBiSCZ.AssociatedField;
-            lOsF0Z = KBiSCZ.ContentType;
-            this.jf = KBiSCZ.LibraryColumn;
-            this.jg = KBiSCZ.ExternalContentType;
+            Q1G7D = logDataSet.Library;
+            UwP4Y = logDataSet.AssociatedField;
+            lOsF0Z = logDataSet.ContentType;
+            this.jf = logDataSet.LibraryColumn;
+            this.jg = logDataSet.ExternalContentType;
         }
     }
 }

@@ -50,17 +50,17 @@ namespace ListUpdaterEngine
 						// them as excluded; processedFields keeps a field that several columns map
 						// to from being validated twice.
 						field = gs.lzLcFZ[column];
-						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Ц(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Г(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.к(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| processedFields.Contains(field) || mn(item, field) || (ZLQ3L == b.y.aec()
 								&& !gp.Contains(column.ColumnName)))
 						{
@@ -139,17 +139,17 @@ namespace ListUpdaterEngine
 
 						// Same skip rules as tgfWZ, except that a column must always be listed in
 						// HCi25 to be processed here.
-						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
-							|| string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Р(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.У(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Ц(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Г(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.к(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adv(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adw(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.в(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| processedFields.Contains(field) || mn(item, field)
 							|| (!HCi25.Contains(column.ColumnName)))
 						{
@@ -310,7 +310,7 @@ namespace ListUpdaterEngine
 			return string.Empty;
 		}
 
-		private string dNslmZ(ListItemData item, string contentTypeName)
+		private string ApplyContentType(ListItemData item, string contentTypeName)
 		{
 			string message = "";
 			string fieldValue = "", fieldText = "";
@@ -331,15 +331,15 @@ namespace ListUpdaterEngine
 							// A name match whose id does not have the expected prefix still sets
 							// gu, so field checks use it, but no values are written and a message
 							// is returned.
-							if (gu.xRXJGZ.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
+							if (gu.Id.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								gs.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.d6vDpZ(), fieldValue);
+								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.GetInternalName(), fieldValue);
 
-								gs.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+								gs.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.d6vDpZ(), fieldValue);
+								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.GetInternalName(), fieldValue);
 								break;
 							}
 							else
@@ -430,7 +430,7 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					isContentTypeField = gu.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ());
+					isContentTypeField = gu.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName());
 				}
 
 				// For these two field types, the values are split as multi-values and merged into
@@ -458,7 +458,7 @@ namespace ListUpdaterEngine
 						if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue.Replace(b.y.adj(), "").Trim() == string.Empty)
 						{
 							hasMissingRequired = true;
-							messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());
+							messages.AppendLine(b.y.adk() + field.GetDisplayName() + b.y.adl());
 						}
 					}
 				}
@@ -476,7 +476,7 @@ namespace ListUpdaterEngine
 							if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue == string.Empty)
 							{
 								hasMissingRequired = true;
-								messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());
+								messages.AppendLine(b.y.adk() + field.GetDisplayName() + b.y.adl());
 							}
 						}
 					}
@@ -502,7 +502,7 @@ namespace ListUpdaterEngine
 			}
 		}
 
-		private void rZnm3Z(string contentTypeKey, ContentTypeSource source)
+		private void AddContentTypeSource(string contentTypeKey, ContentTypeSource source)
 		{
 			if (!gs.zDm7vZ.ContainsKey(contentTypeKey))
 			{
@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
 							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
-								details.Created = YU5yFZ;
+								details.Created = createdDate;
 							}
 							else
 							{
@@ -726,7 +726,7 @@ namespace ListUpdaterEngine
 							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
-								details.Created = YU5yFZ;
+								details.Created = createdDate;
 							}
 							else
 							{

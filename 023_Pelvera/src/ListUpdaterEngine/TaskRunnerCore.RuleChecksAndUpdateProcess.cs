@@ -181,7 +181,7 @@ namespace ListUpdaterEngine
             gh = new char[] { '"', '/', ' ' };
             gk = string.Empty;
             gl = string.Empty;
-            aYoSiZ = string.Empty;
+            metadataFileStatus = string.Empty;
             DHnxq = "";
             Z4Pz7Z = "";
             gv = "";
@@ -189,8 +189,8 @@ namespace ListUpdaterEngine
             gx = "";
             gy = "";
             aAgrYZ = "";
-            VVec4Z = "";
-            u0tZSZ = "";
+            rowAction = "";
+            attachmentColumn = "";
             G9UG9 = "";
             gz = ItemActionOptions.UpdateOrCreate;
             ha = FolderDeleteOption.None;
@@ -198,7 +198,7 @@ namespace ListUpdaterEngine
             B7msN = string.Empty;
             rRgYy = string.Empty;
             umLokZ = true;
-            YU5yFZ = DateTime.Now;
+            createdDate = DateTime.Now;
             l1yHZ = DateTime.MinValue;
             hp = DateTime.Now;
             hq = DateTime.MinValue;
@@ -233,7 +233,7 @@ namespace ListUpdaterEngine
             ii = b.y.acc();
             ij = b.y.acc();
             ik = string.Empty;
-            Lg3ShZ = string.Empty;
+            modifiedByAccount = string.Empty;
             il = string.Empty;
             im = string.Empty;
             io = string.Empty;
@@ -279,7 +279,7 @@ namespace ListUpdaterEngine
             {
                 if (gn.Lookup.MetadataFile != "")
                 {
-                    aYoSiZ = "";
+                    metadataFileStatus = "";
 
                     // When the batch file also serves as the lookup file, lb sets kf. In update
                     // modes kf is read again below, so that value is replaced there.
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    aYoSiZ = b.y.arw();
+                    metadataFileStatus = b.y.arw();
                     n7MJd();
                 }
             }
@@ -328,7 +328,7 @@ namespace ListUpdaterEngine
             // kf comes from the lookup or update file and is never checked for zero before this
             // division, so kf = 0 makes 1.0 / kf positive infinity and the step is Infinity rather
             // than an exception. Example: kf = 400 gives 0.25 percent per row.
-            NEChGZ = (1.0 / kf) * 100.0;
+            percentPerStep = (1.0 / kf) * 100.0;
             return true;
         }
 
@@ -400,7 +400,7 @@ namespace ListUpdaterEngine
                         {
                             gw = gn.Metadata.ReferenceColumn;
                             aAgrYZ = gn.Metadata.ActionColumn;
-                            u0tZSZ = gn.Metadata.AttachmentColumn;
+                            attachmentColumn = gn.Metadata.AttachmentColumn;
                             // The Љ and Ј columns are optional. When a column is absent, its field
                             // keeps the empty value it was reset to above.
                             if (dr.Table.Columns.IndexOf(b.y.Љ()) != -1)
@@ -427,16 +427,16 @@ namespace ListUpdaterEngine
                                 jp = "";
                             }
 
-                            // VVec4Z and G9UG9 are not reset for each row. When the column is
+                            // rowAction and G9UG9 are not reset for each row. When the column is
                             // missing or the option is off, the value from the previous row
                             // carries over.
                             if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(aAgrYZ) != -1)
                             {
-                                VVec4Z = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
+                                rowAction = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
                             }
-                            if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(u0tZSZ) != -1)
+                            if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
                             {
-                                G9UG9 = (DBNull.Value.Equals(dr[u0tZSZ]) ? "" : dr[u0tZSZ].ToString());
+                                G9UG9 = (DBNull.Value.Equals(dr[attachmentColumn]) ? "" : dr[attachmentColumn].ToString());
                             }
                         }
                         catch (Exception error)
@@ -453,34 +453,34 @@ namespace ListUpdaterEngine
                                 gn.FileOptions.VersionSuppressRequired = false;
                                 // An empty action cell leaves gz unchanged, so the row runs with
                                 // the previous row's action.
-                                if (!string.IsNullOrEmpty(VVec4Z))
+                                if (!string.IsNullOrEmpty(rowAction))
                                 {
-                                    if (string.Compare(VVec4Z, b.y.aqj(), true) == 0 || string.Compare(VVec4Z, b.y.aqk(), true) == 0 || string.Compare(VVec4Z, b.y.aql(), true) == 0)
+                                    if (string.Compare(rowAction, b.y.aqj(), true) == 0 || string.Compare(rowAction, b.y.aqk(), true) == 0 || string.Compare(rowAction, b.y.aql(), true) == 0)
                                     {
                                         gz = ItemActionOptions.Update;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqm(), true) == 0 || string.Compare(VVec4Z, b.y.aqn(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqm(), true) == 0 || string.Compare(rowAction, b.y.aqn(), true) == 0)
                                     {
                                         gz = ItemActionOptions.UpdateOrCreate;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqo(), true) == 0 || string.Compare(VVec4Z, b.y.aqp(), true) == 0 || string.Compare(VVec4Z, b.y.aqq(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqo(), true) == 0 || string.Compare(rowAction, b.y.aqp(), true) == 0 || string.Compare(rowAction, b.y.aqq(), true) == 0)
                                     {
                                         gz = ItemActionOptions.CreateNew;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqr(), true) == 0 || string.Compare(VVec4Z, b.y.aqs(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqr(), true) == 0 || string.Compare(rowAction, b.y.aqs(), true) == 0)
                                     {
                                         gz = ItemActionOptions.OverwriteItem;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqt(), true) == 0 || string.Compare(VVec4Z, b.y.aqu(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqt(), true) == 0 || string.Compare(rowAction, b.y.aqu(), true) == 0)
                                     {
                                         gz = ItemActionOptions.Update;
                                         gn.FileOptions.VersionSuppressRequired = true;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aqv(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aqv(), true) == 0)
                                     {
                                         gz = ItemActionOptions.Delete;
                                     }
-                                    else if (string.Compare(VVec4Z, b.y.aoj(), true) == 0)
+                                    else if (string.Compare(rowAction, b.y.aoj(), true) == 0)
                                     {
                                         gz = ItemActionOptions.DeleteAttachments;
                                     }
@@ -539,8 +539,8 @@ namespace ListUpdaterEngine
                     {
                         // This column is read without the IndexOf check used in metadata mode, so
                         // the update file must contain it.
-                        VVec4Z = (DBNull.Value.Equals(dr[b.y.aqz()]) ? "" : dr[b.y.aqz()].ToString());
-                        if (VVec4Z == b.y.aqv())
+                        rowAction = (DBNull.Value.Equals(dr[b.y.aqz()]) ? "" : dr[b.y.aqz()].ToString());
+                        if (rowAction == b.y.aqv())
                         {
                             // ZISES picks single-item Delete. When it is false, DeleteAll is used.
                             if (ZISES)
@@ -724,12 +724,12 @@ namespace ListUpdaterEngine
                                     // avoid walking the field collection again.
                                     if (gz != ItemActionOptions.CreateNew)
                                     {
-                                        if (_referenceField == null || string.Compare(gw, _referenceField.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0)
+                                        if (_referenceField == null || string.Compare(gw, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0)
                                         {
                                             // In this case the reference option is switched off on
                                             // the shared settings object gn, so every later row in
                                             // the batch runs without it.
-                                            if (_referenceField != null && _referenceField.d6vDpZ() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
+                                            if (_referenceField != null && _referenceField.GetInternalName() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
                                             {
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arj());
                                                 gn.Metadata.ReferenceOption = false;
@@ -747,8 +747,8 @@ namespace ListUpdaterEngine
                                     // gw and gy are taken from the field that was found, so later
                                     // rows compare against its real name and not the spelling from
                                     // the file.
-                                    gw = _referenceField.ytPx1Z();
-                                    gy = _referenceField.d6vDpZ();
+                                    gw = _referenceField.GetDisplayName();
+                                    gy = _referenceField.GetInternalName();
                                     if (_referenceField.__ncf41e033f3c781e2bc94b62d())
                                     {
                                         _referenceField.__n35d335074b2cd36341ea26db(ft);
@@ -840,7 +840,7 @@ namespace ListUpdaterEngine
                             // folder path.
                             if (string.Equals(gr.__n3a21fcf66279c01ec0056d00(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                tmpFileDirectory = gk.Substring(gr.KsvQaZ().__n35486bd99d56c30be7b46863().Length);
+                                tmpFileDirectory = gk.Substring(gr.GetWeb().__n35486bd99d56c30be7b46863().Length);
                             }
                             else
                             {
@@ -922,7 +922,7 @@ namespace ListUpdaterEngine
                             }
 
                             kg = true;
-                            j1TU1Z = 100;
+                            currentStepPercent = 100;
                             ke = (ke + 1);
                             eaBt();
                             nk();
@@ -990,7 +990,7 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            if (string.Compare(field.ytPx1Z(), fieldName.Trim(), true, CultureInfo.InvariantCulture) == 0 || string.Compare(field.ytPx1Z().Replace(b.y.Ќ(), b.y.Ў()), fieldName, true, CultureInfo.InvariantCulture) == 0)
+                            if (string.Compare(field.GetDisplayName(), fieldName.Trim(), true, CultureInfo.InvariantCulture) == 0 || string.Compare(field.GetDisplayName().Replace(b.y.Ќ(), b.y.Ў()), fieldName, true, CultureInfo.InvariantCulture) == 0)
                             {
                                 foundField = field;
                                 break;

@@ -23,7 +23,7 @@ namespace ListUpdaterEngine
 
 		private string BuildWhereClause(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, ref a.qrUBcZ condition, ref a.c combined)
 		{
-			string fieldName = field.d6vDpZ();
+			string fieldName = field.GetInternalName();
 			// BuildWhereClause keeps a running filter across calls through its ref parameters: the
 			// first call creates a single condition, the next wraps it into a combined one, and
 			// later calls extend the combined one. Any exception yields an empty clause, so
@@ -118,7 +118,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -173,7 +173,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -242,7 +242,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -293,7 +293,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.anm()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Contains(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ann()))
 					{
@@ -359,7 +359,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(compareOperator, a.y.anm()))
 				{
-					condition = a.qrUBcZ.Qs5LUZ(fieldName, fieldType, fieldValue);
+					condition = a.qrUBcZ.Contains(fieldName, fieldType, fieldValue);
 				}
 				else if (string.Equals(compareOperator, a.y.ann()))
 				{
@@ -429,7 +429,7 @@ namespace ListUpdaterEngine
 		{
 			this.y0wycZ = string.Empty;
 			this.dk = 0.0;
-			this.YU5yFZ = DateTime.Now;
+			this.createdDate = DateTime.Now;
 			this.dl = DateTime.Now;
 			this.BP2AZ = string.Empty;
 			this.PjDBl = string.Empty;
@@ -441,7 +441,7 @@ namespace ListUpdaterEngine
 				if (item.__ncaf97de34d89f8a7e0b0c006())
 				{
 					this.dk = 0.0;
-					this.YU5yFZ = item.__n0fc594b1c5bd7c30c6eac959();
+					this.createdDate = item.__n0fc594b1c5bd7c30c6eac959();
 					this.dl = item.__nd0fc033fe0615cbd05cb88c8();
 					this.ec = item.BYp5WZ();
 					// The text after the last '.' in ec is used as the extension. With
@@ -518,7 +518,7 @@ namespace ListUpdaterEngine
 					this.en = rows[0];
 					this.R18Bs(this.en);
 				}
-				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
+				this.hq(this.createdDate, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.FillRuleRow(item);
 			}
 			else if (this.ZLQ3L == a.y.ώ() || this.ZLQ3L == a.y.Э())
@@ -528,7 +528,7 @@ namespace ListUpdaterEngine
 					this.de = true;
 					this.en = rows[0];
 				}
-				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
+				this.hq(this.createdDate, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.FillRuleRow(item);
 			}
 			// Delete actions skip every metadata step; only the file properties gathered above
@@ -547,7 +547,7 @@ namespace ListUpdaterEngine
 				}
 				if (this.de && this.en != null)
 				{
-					metadataResult = this.PZzPXZ(item, this.en, out this.dd, false);
+					metadataResult = this.ApplyLookupRow(item, this.en, out this.dd, false);
 					this.MetadataValidationMessage = this.jv(this.MetadataValidationMessage, metadataResult);
 					// ubryP is OR-ed rather than assigned, so an earlier message is never cleared
 					// by a later step that adds nothing.
@@ -601,7 +601,7 @@ namespace ListUpdaterEngine
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
 				// or when the list's version family is RealTime and cz is set. When approvalStatusError is
 				// empty on entry, cz may be null.
-				if (this.approvalStatusError == "" || item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
+				if (this.approvalStatusError == "" || item.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
 				{
 					switch (this.gl.Metadata.FileContentApprovalStatus)
 					{
@@ -701,8 +701,8 @@ namespace ListUpdaterEngine
 						this.qsvqbZ = true;
 					}
 					// The status and comment are written to the item only when the item's list
-					// passes the KsvQaZ check and a status option is selected.
-					if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
+					// passes the GetWeb check and a status option is selected.
+					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
 						item.__n0dbb4f2970696647f5a04bd4(a.y.Υ(), this.eo.ToString());
 						item.__n0dbb4f2970696647f5a04bd4(a.y.Λ(), this.ep);
@@ -776,7 +776,7 @@ namespace ListUpdaterEngine
 				{
 					foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in this.gp.__nec6e1c77fb34b500939e1aa0())
 					{
-						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.d6vDpZ()))
+						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{
 							this.dd = true;
 							if (this.MetadataValidationMessage != string.Empty && !this.MetadataValidationMessage.EndsWith(a.y.ε()))
@@ -787,7 +787,7 @@ namespace ListUpdaterEngine
 							{
 								this.MetadataValidationMessage,
 								a.y.ys(),
-								field.ytPx1Z(),
+								field.GetDisplayName(),
 								a.y.alk()
 							});
 							this.ubryP = (this.ubryP || this.MetadataValidationMessage != string.Empty);

@@ -81,7 +81,7 @@ namespace ListUpdaterEngine
                 // to MetadataValidationMessage, and a non-empty MetadataValidationMessage marks the item as having warnings.
                 if (((this.de 
                             && (this.en != null)))) {
-                    rowMessage = PZzPXZ(e, this.en, out this.dd);
+                    rowMessage = ApplyLookupRow(e, this.en, out this.dd);
                     this.MetadataValidationMessage = jv(this.MetadataValidationMessage, rowMessage);
                     this.ubryP = ((this.ubryP 
                                 || (this.MetadataValidationMessage != string.Empty)));
@@ -334,12 +334,12 @@ namespace ListUpdaterEngine
                         // gq.ayi.
                         if (((((mappedColumn != null) 
                                         && (mappedColumn.q4CKF() == true)) 
-                                        && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.d6vDpZ()) == true) 
+                                        && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.GetInternalName()) == true) 
                                         && (string.Equals(mappedColumn.GetDefaultValue(), string.Empty, StringComparison.Ordinal) == true)))) 
                                         && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
                         {
                             if (((e != null) 
-                                        && (this.IsFieldValueEmpty(e, mappedColumn.d6vDpZ()) == true)))
+                                        && (this.IsFieldValueEmpty(e, mappedColumn.GetInternalName()) == true)))
                             {
                                 this.dd = true;
                                 if (((this.MetadataValidationMessage != string.Empty) 
@@ -347,7 +347,7 @@ namespace ListUpdaterEngine
                                 {
                                     this.MetadataValidationMessage = (this.MetadataValidationMessage + a.y.ε());
                                 }
-                                this.MetadataValidationMessage = (this.MetadataValidationMessage + (a.y.ys() + (mappedColumn.ytPx1Z() + a.y.alk())));
+                                this.MetadataValidationMessage = (this.MetadataValidationMessage + (a.y.ys() + (mappedColumn.GetDisplayName() + a.y.alk())));
                                 this.ubryP = ((this.ubryP 
                                             || (this.MetadataValidationMessage != string.Empty)));
                             }
@@ -592,7 +592,7 @@ namespace ListUpdaterEngine
                                 result = (result + a.y.aky());
                             }
                             columnTypeText = (a.y.akz() + importedColumnType);
-                            e.__n1c6492379ec0332392778fe9(column.d6vDpZ(), columnTypeText);
+                            e.__n1c6492379ec0332392778fe9(column.GetInternalName(), columnTypeText);
                         }
                         else
                         {
@@ -605,11 +605,11 @@ namespace ListUpdaterEngine
                                             || ((columnType == a.y.ala()) 
                                             || (columnType == a.y.alb()))))
                                 {
-                                    e.__na8e3d726f580eb7071e9ef5a(column.d6vDpZ(), System.DateTimeKind.Local);
+                                    e.__na8e3d726f580eb7071e9ef5a(column.GetInternalName(), System.DateTimeKind.Local);
                                 }
                             }
                             result = column.GetCompiledValue(value, ref importedColumnType, ref columnTypeText, false);
-                            e.__n0dbb4f2970696647f5a04bd4(column.d6vDpZ(), importedColumnType);
+                            e.__n0dbb4f2970696647f5a04bd4(column.GetInternalName(), importedColumnType);
                         }
                     }
                 }
@@ -784,7 +784,7 @@ namespace ListUpdaterEngine
                     }
                     // When dn is MinValue the created value is written as Unspecified and the kind
                     // is then reset to Utc. A field value is written as Utc.
-                    if ((e.KsvQaZ().__n3bb7b983834f2523ff7a01f9() == true))
+                    if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
@@ -945,7 +945,7 @@ namespace ListUpdaterEngine
                             this.dh = true;
                         }
                     }
-                    if ((e.KsvQaZ().__n3bb7b983834f2523ff7a01f9() == true))
+                    if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))

@@ -111,7 +111,7 @@ namespace ListUpdaterEngine
                                 {
                                     gu = gl.Metadata.ReferenceColumn;
                                     aAgrYZ = gl.Metadata.ActionColumn;
-                                    u0tZSZ = gl.Metadata.AttachmentColumn;
+                                    attachmentColumn = gl.Metadata.AttachmentColumn;
 
                                     // Path and FileLoc are optional columns. A missing column or
                                     // DBNull gives an empty string, never null.
@@ -142,22 +142,22 @@ namespace ListUpdaterEngine
                                         fj = "";
                                     }
 
-                                    // When the action or attachment column is absent, VVec4Z or
+                                    // When the action or attachment column is absent, rowAction or
                                     // G9UG9 keeps whatever the previous row set, because neither
                                     // is reset for each row here.
                                     if (gl.Metadata.MixedActionOption)
                                     {
                                         if (row.Table.Columns.IndexOf(aAgrYZ) != -1)
                                         {
-                                            VVec4Z = (DBNull.Value.Equals(row[aAgrYZ])) ? "" : row[aAgrYZ].ToString();                                        
+                                            rowAction = (DBNull.Value.Equals(row[aAgrYZ])) ? "" : row[aAgrYZ].ToString();                                        
                                         }
                                     }
                                     
                                     if (gl.Metadata.AttachmentOption)
                                     {
-                                        if (row.Table.Columns.IndexOf(u0tZSZ) != -1)
+                                        if (row.Table.Columns.IndexOf(attachmentColumn) != -1)
                                         {
-                                            G9UG9 = (DBNull.Value.Equals(row[u0tZSZ])) ? "" : row[u0tZSZ].ToString();                                        
+                                            G9UG9 = (DBNull.Value.Equals(row[attachmentColumn])) ? "" : row[attachmentColumn].ToString();                                        
                                         }
                                     }
                                 }
@@ -181,12 +181,12 @@ namespace ListUpdaterEngine
                                         gl.FileOptions.VersionSuppressRequired=false;
                                         // An empty action cell leaves gx as it was, so the row
                                         // runs with the previous row's action.
-                                        if (!string.IsNullOrEmpty(VVec4Z))
+                                        if (!string.IsNullOrEmpty(rowAction))
                                         {
                                         // The match ignores case, because the text is lowered
                                         // first. It is still exact otherwise, so extra spaces or
                                         // unknown wording fall to None.
-                                        switch (VVec4Z.ToLower())
+                                        switch (rowAction.ToLower())
                                         {    
                                             case "retag":
                                             case "retag selected (update tag)":
@@ -290,8 +290,8 @@ namespace ListUpdaterEngine
                                 // Modes ώ and Э take the action from a fixed "Action" column. The
                                 // match to "Delete" is case-sensitive. Any other value, empty
                                 // included, becomes UpdateAll.
-                                VVec4Z = (DBNull.Value.Equals(row["Action"])) ? "" : row["Action"].ToString();
-                                if (VVec4Z=="Delete" )
+                                rowAction = (DBNull.Value.Equals(row["Action"])) ? "" : row["Action"].ToString();
+                                if (rowAction=="Delete" )
                                 {
                                     // ZISES picks a single Delete over DeleteAll.
                                     if (ZISES)
@@ -496,14 +496,14 @@ namespace ListUpdaterEngine
                                             // match, it is looked up again by name through hu.
                                             if ((gx != ItemActionOptions.CreateNew))
                                             {
-                                                if ((_referenceField == null || string.Compare(gu, _referenceField.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0))
+                                                if ((_referenceField == null || string.Compare(gu, _referenceField.GetDisplayName(), true, CultureInfo.InvariantCulture) != 0))
                                                 {
                                                     // When the default key is "Reference" but the
                                                     // reference column name is just the placeholder
                                                     // "reference column", reference matching is turned
                                                     // off for the rest of the run instead of looking the
                                                     // column up.
-                                                    if ((_referenceField != null && _referenceField.d6vDpZ() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
+                                                    if ((_referenceField != null && _referenceField.GetInternalName() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
                                                     {
                                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                                         a.y.xz(), 
@@ -525,8 +525,8 @@ namespace ListUpdaterEngine
                                         // again.
                                         if ((_referenceField != null))
                                         {
-                                            gu = _referenceField.ytPx1Z();
-                                            gw = _referenceField.d6vDpZ();
+                                            gu = _referenceField.GetDisplayName();
+                                            gw = _referenceField.GetInternalName();
                                             if ((_referenceField.__ncf41e033f3c781e2bc94b62d()))
                                             {
                                                 _referenceField.__n35d335074b2cd36341ea26db(cn);
@@ -618,7 +618,7 @@ namespace ListUpdaterEngine
                                 // This assumes the path starts with that prefix.
                                 if (string.Equals(gp.__n3a21fcf66279c01ec0056d00(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    folderUrl = gi.Substring(gp.KsvQaZ().__n35486bd99d56c30be7b46863().Length);
+                                    folderUrl = gi.Substring(gp.GetWeb().__n35486bd99d56c30be7b46863().Length);
                                 }
                                 else
                                 {
@@ -699,7 +699,7 @@ namespace ListUpdaterEngine
                                 }
                                 
                                 ga = true;
-                                j1TU1Z = 100;
+                                currentStepPercent = 100;
                                 fy++;
                                 eaBt();
                                 ji();
@@ -894,7 +894,7 @@ namespace ListUpdaterEngine
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
 						__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;	
-						folder = item.xmaZdZ().RootFolder();					
+						folder = item.GetList().RootFolder();					
 					    fi = folder.__na125081a0ea7a5c88b26f709();
             }
 

@@ -39,7 +39,7 @@ namespace ListUpdaterEngine
 					string termGuid = spWeb.KQ05a();
 					bool canContinue = true;//Condition to break the loop
 					bool hasInvalidChars = false;
-					int lcid = spWeb.xmaZdZ().__nc42249396cb3145d78cca72c();
+					int lcid = spWeb.GetList().__nc42249396cb3145d78cca72c();
 					try
 					{
 						// Any segment with one of these characters rejects the whole value before
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
 							{
 								// new Guid throws FormatException if termGuid is not in GUID form.
 								// That message is then rethrown below as an ApplicationException.
-								termDetails = gt.rjzlR(spWeb.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), spWeb.d6vDpZ(), new Guid(termGuid), remainingPath);
+								termDetails = gt.rjzlR(spWeb.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
 							}
 						}
 					}
@@ -274,7 +274,7 @@ namespace ListUpdaterEngine
 		private string
 			mb(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
 		{
-			string webUrl = spWeb.d6vDpZ();
+			string webUrl = spWeb.GetInternalName();
 			string value = termValue;
 			string managedMetadataId = spWeb.__nb0abfb095c5eae6afe17cf63();
 			string direction = b.y.ajh();
@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(condition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -418,7 +418,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -539,7 +539,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aja()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.Contains(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajb()))
 					{
@@ -606,7 +606,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aja()))
 				{
-					result = a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value);
+					result = a.qrUBcZ.Contains(webUrl, managedMetadataId, value);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.ajb()))
 				{
@@ -677,7 +677,7 @@ namespace ListUpdaterEngine
 		{
 			y0wycZ = string.Empty;
 			ho = 0;
-			YU5yFZ = DateTime.Now;
+			createdDate = DateTime.Now;
 			hp = DateTime.Now;
 			BP2AZ = string.Empty;
 			PjDBl = string.Empty;
@@ -688,7 +688,7 @@ namespace ListUpdaterEngine
 				if (spFile.__ncaf97de34d89f8a7e0b0c006())
 				{
 					ho = 0;
-					YU5yFZ = spFile.__n0fc594b1c5bd7c30c6eac959();
+					createdDate = spFile.__n0fc594b1c5bd7c30c6eac959();
 					hp = spFile.__nd0fc033fe0615cbd05cb88c8();
 					ig = spFile.BYp5WZ();
 					// This is the text after the last dot: "report.final.docx" gives "docx". A
@@ -766,7 +766,7 @@ namespace ListUpdaterEngine
 					// Only this mode passes the row to R18Bs before kp runs.
 					R18Bs(it);
 				}
-				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+				kp(createdDate, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
 				FillRuleRow(spFile);
 			}
 
@@ -777,7 +777,7 @@ namespace ListUpdaterEngine
 					hi = true;
 					it = rows[0];
 				}
-				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+				kp(createdDate, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
 				FillRuleRow(spFile);
 			}
 
@@ -804,7 +804,7 @@ namespace ListUpdaterEngine
 				// Lookups run only when a source row was found.
 				if ((hi) && it != null)
 				{
-					lookupResult = PZzPXZ(spFile, it, out hh, false);
+					lookupResult = ApplyLookupRow(spFile, it, out hh, false);
 					MetadataValidationMessage = lf(MetadataValidationMessage, lookupResult);
 					ubryP = ubryP || MetadataValidationMessage != string.Empty;
 				}
@@ -867,7 +867,7 @@ namespace ListUpdaterEngine
 
 				// The status is resolved here when na returned nothing. On SharePoint Online with
 				// a mapping it is always resolved here, even when na returned text.
-				if (approvalStatusError == "" || (spFile.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
+				if (approvalStatusError == "" || (spFile.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
 				{
 					switch (gn.Metadata.FileContentApprovalStatus)
 					{
@@ -969,7 +969,7 @@ namespace ListUpdaterEngine
 
 					// Status and comment fields are written only when the library's check passes
 					// and the status is not Draft.
-					if (spFile.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
 						spFile.__n0dbb4f2970696647f5a04bd4(b.y.к(), iu.ToString());
 						spFile.__n0dbb4f2970696647f5a04bd4(b.y.в(), iv);

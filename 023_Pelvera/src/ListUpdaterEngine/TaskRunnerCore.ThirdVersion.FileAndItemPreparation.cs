@@ -48,7 +48,7 @@ namespace ListUpdaterEngine
                 }
                 // Both branches pass the same arguments with a final false. Keep the two calls
                 // identical so that each mode sees the same state.
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 lg(file);
             }
             else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
@@ -58,7 +58,7 @@ namespace ListUpdaterEngine
                     eb = true;
                     fe = rows[0];
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 lg(file);
             }
 
@@ -80,11 +80,11 @@ namespace ListUpdaterEngine
                 Hd6Am(file);
             }
 
-            // PZzPXZ runs only when a source row was matched. Its result replaces MetadataValidationMessage instead
+            // ApplyLookupRow runs only when a source row was matched. Its result replaces MetadataValidationMessage instead
             // of appending to it, so messages gathered earlier are lost here.
             if (eb && fe != null)
             {
-                MetadataValidationMessage = PZzPXZ(file, fe, out ea);
+                MetadataValidationMessage = ApplyLookupRow(file, fe, out ea);
                 // ubryP only ever goes from false to true in this method, so a later empty result
                 // cannot clear an earlier warning.
                 ubryP = ubryP || MetadataValidationMessage != string.Empty;
@@ -228,7 +228,7 @@ namespace ListUpdaterEngine
             if (hasMappedColumns)
             {
                 // sourceRow stays null when no row matched, so BuildMappedValues must accept a null row. The
-                // result is appended, unlike the PZzPXZ result above.
+                // result is appended, unlike the ApplyLookupRow result above.
                 DataRow sourceRow = null;
                 if (eb && fe != null)
                 {
@@ -287,7 +287,7 @@ namespace ListUpdaterEngine
                     fe = rows[0];
                     R18Bs(fe);
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 FillRuleRow(item);
             }
             else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
@@ -297,7 +297,7 @@ namespace ListUpdaterEngine
                     eb = true;
                     fe = rows[0];
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+                lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 FillRuleRow(item);
             }
 
@@ -321,7 +321,7 @@ namespace ListUpdaterEngine
             // the row step and the lookup step can both contribute to the same item's message.
             if (eb && fe != null)
             {
-                rowResult = PZzPXZ(item, fe, out ea, false);
+                rowResult = ApplyLookupRow(item, fe, out ea, false);
                 MetadataValidationMessage = kp(MetadataValidationMessage, rowResult);
                 ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
 
             // The chain reads the item's site version family. On SharePoint Online with a dv, the
             // status is resolved again even when jw already reported an error.
-            bool isOnline = item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
+            bool isOnline = item.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
             if (approvalStatusError == "" || (isOnline && dv != null))
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
@@ -427,7 +427,7 @@ namespace ListUpdaterEngine
                 // The status and comment are written as item fields only when this check on the
                 // item passes and the status is explicit. A Default status leaves the fields
                 // untouched.
-                if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
                     item.__n0dbb4f2970696647f5a04bd4(u.τ(), ff.ToString());
                     item.__n0dbb4f2970696647f5a04bd4(u.μ(), fg);
@@ -506,11 +506,11 @@ namespace ListUpdaterEngine
                     // value, is not already mapped in fp.awf, and is empty on the item. All of
                     // these conditions must hold.
                     if (field != null && field.q4CKF() &&
-                        fw.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) &&
+                        fw.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) &&
                         field.GetDefaultValue() == string.Empty &&
                         !fp.awf.ContainsValue(field) &&
                         item != null &&
-                        IsFieldValueEmpty(item, field.d6vDpZ()))
+                        IsFieldValueEmpty(item, field.GetInternalName()))
                     {
                         ea = true;
                         if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(u.acn()))
@@ -519,7 +519,7 @@ namespace ListUpdaterEngine
                         }
                         // Example: with "A" already recorded and a field titled "Title", the
                         // result is "A", a separator, then the zh/amt text wrapped around "Title".
-                        MetadataValidationMessage = string.Concat(MetadataValidationMessage, u.zh(), field.ytPx1Z(), u.amt());
+                        MetadataValidationMessage = string.Concat(MetadataValidationMessage, u.zh(), field.GetDisplayName(), u.amt());
                         ubryP = ubryP || MetadataValidationMessage != string.Empty;
                     }
                 }

@@ -264,9 +264,9 @@ namespace ListUpdaterEngine {
                     }
                 }
             }
-            // ht is called unless xmaZdZ's value is exactly 1, in which case hs is called. Both
+            // ht is called unless GetList's value is exactly 1, in which case hs is called. Both
             // get the same progress step.
-            if ((item.xmaZdZ().__n44743630dc4ac83e8f128480() != 1))
+            if ((item.GetList().__n44743630dc4ac83e8f128480() != 1))
             {
                 this.ht(item, progressStep);
             }
@@ -342,7 +342,7 @@ namespace ListUpdaterEngine {
                 {
                     // The name comparison ignores case and uses the invariant culture, so "Ref"
                     // and "REF" match.
-                    if ((string.Compare(this.fl.Metadata.ReferenceColumn, field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                    if ((string.Compare(this.fl.Metadata.ReferenceColumn, field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                     {
                         switch (this.gc)
                         {
@@ -404,17 +404,17 @@ namespace ListUpdaterEngine {
                         // IsReferenceColumnSkipped says so. In ua mode, a column not listed in fm
                         // is skipped as well.
                         if ((field == null) 
-                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
                                     || ((this.ZLQ3L == u.ua()) 
@@ -433,7 +433,7 @@ namespace ListUpdaterEngine {
                             {
                                 // The row's column names use '#' where field names have '.'. For
                                 // example, field "Doc.Type" is read from row column "Doc#Type".
-                                value = row[field.ytPx1Z().Replace('.', '#')].ToString();
+                                value = row[field.GetDisplayName().Replace('.', '#')].ToString();
                             }
                             else
                             {
@@ -466,7 +466,7 @@ namespace ListUpdaterEngine {
                         }
                         else
                         {
-                            value = row[field.ytPx1Z().Replace('.', '#')].ToString();
+                            value = row[field.GetDisplayName().Replace('.', '#')].ToString();
                         }
                         fieldValue = string.Empty;
                         error = string.Empty;
@@ -606,17 +606,17 @@ namespace ListUpdaterEngine {
                         field = null;
                         field = this.fp.lzLcFZ[column];
                         if ((field == null) 
-                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
                                     || ((this.ZLQ3L == u.ua()) 
@@ -695,17 +695,17 @@ namespace ListUpdaterEngine {
                         field = null;
                         field = this.fp.lzLcFZ[column];
                         if ((field == null) 
-                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
-                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (processedFields.Contains(field) == true) 
                                     || (this.IsReferenceColumnSkipped(item, field) == true) 
                                     || (this.HCi25.Contains(column.ColumnName) == false))
@@ -939,14 +939,14 @@ namespace ListUpdaterEngine {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
                             this.fw = contentType;
-                            // Only types whose xRXJGZ does not start with aij are applied. A
+                            // Only types whose Id does not start with aij are applied. A
                             // matching name with that prefix gives the aiq message instead.
-                            if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
+                            if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
                                 this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aiq(), contentTypeName);
@@ -969,7 +969,7 @@ namespace ListUpdaterEngine {
         }
         
         /// <summary>
-        /// For folders, only content types whose xRXJGZ starts with aij are applied. For files,
+        /// For folders, only content types whose Id starts with aij are applied. For files,
         /// only those that do not start with it. A name match of the other kind gives ain or aio.
         /// </summary>
         private string SetContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
@@ -989,12 +989,12 @@ namespace ListUpdaterEngine {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
                                 this.fw = contentType;
-                                if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
                                     this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                    this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                    this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1009,12 +1009,12 @@ namespace ListUpdaterEngine {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
                                 this.fw = contentType;
-                                if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
+                                if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
                                     this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                    this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                    this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);
@@ -1037,7 +1037,7 @@ namespace ListUpdaterEngine {
         }
         
         /// <summary>
-        /// For list items, only content types whose xRXJGZ starts with aij are applied. Other
+        /// For list items, only content types whose Id starts with aij are applied. Other
         /// matches give aik, and an unknown name gives ail.
         /// </summary>
         private string SetContentType(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string contentTypeName)
@@ -1055,12 +1055,12 @@ namespace ListUpdaterEngine {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
                             this.fw = contentType;
-                            if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                            if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
                                 this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
+                                item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aik(), contentTypeName);

@@ -53,17 +53,17 @@ namespace ListUpdaterEngine
                         // already handled, or when jl rejects it for this target. In the mode
                         // compared against u.ua(), only columns named in fn are kept.
                         if(field == null ||
-                            string.Compare(u.vp(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(u.vo(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ahd(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.Ϊ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.έ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ΰ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.xn(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.τ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ais(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.agg(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.μ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.vo(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ahd(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.Ϊ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.έ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ΰ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.xn(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.τ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ais(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.agg(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.μ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || 
                             jl(target, field) ||
                             (ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))) continue;
@@ -150,17 +150,17 @@ namespace ListUpdaterEngine
                         field = fp.lzLcFZ[column];
                         
                         if(field == null ||
-                            string.Compare(u.vp(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(u.vo(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ahd(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.Ϊ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.έ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ΰ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.xn(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.τ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.ais(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.agg(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 || 
-                            string.Compare(u.μ(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(u.vo(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ahd(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.Ϊ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.έ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ΰ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.xn(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.τ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.ais(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.agg(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 || 
+                            string.Compare(u.μ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
                             processedFields.Contains(field) || 
                             jl(target, field) ||
                             (!HCi25.Contains(column.ColumnName))) continue;
@@ -407,7 +407,7 @@ namespace ListUpdaterEngine
         }
         
         /// <summary>
-        /// Works out the file created date (YU5yFZ) and modified date (ei) from the configured
+        /// Works out the file created date (createdDate) and modified date (ei) from the configured
         /// options. Problems go into MetadataValidationMessage through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
@@ -430,29 +430,29 @@ namespace ListUpdaterEngine
                             
                             // DateTime.MinValue is the marker for no date, and it is also what
                             // every failed parse leaves behind.
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             break;
                             
                         case SystemDateUpdateOptions.Custom:
                             
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             try
                             {
                                 // Custom dates are parsed with the current culture, so the same
                                 // text can give a different date on machines with different
                                 // regional settings.
-                                YU5yFZ = DateTime.Parse(fl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
+                                createdDate = DateTime.Parse(fl.Metadata.FileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {
                                 createdDateError = u.akk() + ex.Message + u.akl() + fl.Metadata.FileCreatedDate + u.aaf();
-                                YU5yFZ = DateTime.MinValue;
+                                createdDate = DateTime.MinValue;
                             }
                             break;
                             
                         case SystemDateUpdateOptions.DataTableColumn:
                             
-                            YU5yFZ = DateTime.MinValue;
+                            createdDate = DateTime.MinValue;
                             
                             if(fe != null)
                             {
@@ -479,17 +479,17 @@ namespace ListUpdaterEngine
                                 {
                                     if(dateTimeFormat.Trim() == "")
                                     {
-                                        YU5yFZ = DateTime.Parse(createdDateValue, CultureInfo.CurrentCulture);
+                                        createdDate = DateTime.Parse(createdDateValue, CultureInfo.CurrentCulture);
                                     }
                                     else
                                     {
-                                        YU5yFZ = DateTime.ParseExact(createdDateValue, dateTimeFormat.Trim(), CultureInfo.InvariantCulture);
+                                        createdDate = DateTime.ParseExact(createdDateValue, dateTimeFormat.Trim(), CultureInfo.InvariantCulture);
                                     }
                                 }
                                 catch(Exception ex)
                                 {
                                     createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(createdDateValue);
-                                    YU5yFZ = DateTime.MinValue;
+                                    createdDate = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
                                     // MetadataValidationMessage and ubryP. Errors from the other branches are handled
@@ -505,7 +505,7 @@ namespace ListUpdaterEngine
                             try
                             {
                                 // For this option the created date is read from the source file
-                                // into l1yHZ, not into YU5yFZ.
+                                // into l1yHZ, not into createdDate.
                                 l1yHZ = sourceFile.__n0fc594b1c5bd7c30c6eac959();
                             }
                             catch(Exception ex)
@@ -531,8 +531,8 @@ namespace ListUpdaterEngine
                             try
                             {
                                 // The alternate is parsed with the current culture. If the parse
-                                // fails, YU5yFZ keeps whatever value it held before.
-                                YU5yFZ = DateTime.Parse(dv.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
+                                // fails, createdDate keeps whatever value it held before.
+                                createdDate = DateTime.Parse(dv.MetadataSettings.AlternateFileCreatedDate, CultureInfo.CurrentCulture);
                             }
                             catch(Exception ex)
                             {

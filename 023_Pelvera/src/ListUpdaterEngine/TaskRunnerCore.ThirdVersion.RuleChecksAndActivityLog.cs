@@ -48,7 +48,7 @@ namespace ListUpdaterEngine
                                 if (f.q4CKF())
                                 {
                                     // Fields whose name equals u.xn() are never copied.
-                                    if (f.d6vDpZ() != u.xn())
+                                    if (f.GetInternalName() != u.xn())
                                     {
                                         if (f.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                         {
@@ -58,74 +58,74 @@ namespace ListUpdaterEngine
                                             // example, 2020-03-01T00:30:00Z with a value of 60
                                             // gives 2020-02-29 23:30, which is stored as the date
                                             // 29 Feb.
-                                            if (DateTime.TryParse(e.GetListItemProperties()[f.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
+                                            if (DateTime.TryParse(e.GetListItemProperties()[f.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                                             out tempDate))
                                             {
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
                                             }
                                             else
                                             {
                                                 // An unparseable or empty date is stored as
                                                 // DateTime.MinValue, so a rule compares against the
                                                 // minimum date rather than failing.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = DateTime.MinValue;
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = DateTime.MinValue;
                                             }
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                         {
-                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
                                                 // The text is parsed as a double in the current
                                                 // culture, so a fractional part is kept.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.GetListItemProperties()[f.d6vDpZ()].ToString());
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
                                                 // An empty number is stored as 0, so a rule cannot
                                                 // tell an empty value from a real zero.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = 0;
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0;
                                             }
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                         {
-                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
                                                 // This is parsed with the current culture, so the
                                                 // decimal separator of the machine applies.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.GetListItemProperties()[f.d6vDpZ()].ToString());
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = double.Parse(e.GetListItemProperties()[f.GetInternalName()].ToString());
                                             }
                                             else
                                             {
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = 0d;
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = 0d;
                                             }
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xt())
                                         {
-                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
                                                 // The text is compared exactly, case included, with
                                                 // u.vr(). Anything else, except empty, maps to
                                                 // u.xv().
-                                                if (e.GetListItemProperties()[f.d6vDpZ()].ToString() == u.vr())
+                                                if (e.GetListItemProperties()[f.GetInternalName()].ToString() == u.vr())
                                                 {
-                                                    qFzLeZ[f.d6vDpZ() + u.xp()] = u.xu();
+                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xu();
                                                 }
                                                 else
                                                 {
-                                                    qFzLeZ[f.d6vDpZ() + u.xp()] = u.xv();
+                                                    qFzLeZ[f.GetInternalName() + u.xp()] = u.xv();
                                                 }
                                             }
                                             else
                                             {
                                                 // An empty value becomes an empty string here, not a
                                                 // false value.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = "";
+                                                qFzLeZ[f.GetInternalName() + u.xp()] = "";
                                             }
                                         }
                                         else
                                         {
                                             // Other field types are copied as their text.
-                                            qFzLeZ[f.d6vDpZ() + u.xp()] = e.GetListItemProperties()[f.d6vDpZ()].ToString();
+                                            qFzLeZ[f.GetInternalName() + u.xp()] = e.GetListItemProperties()[f.GetInternalName()].ToString();
                                         }
                                     }
                                 }
@@ -316,8 +316,8 @@ namespace ListUpdaterEngine
                             // There are two matches, both ignoring case: the field name against
                             // the trimmed destination, or the name with u.xg() replaced by u.xh()
                             // against the destination as given. The first matching field wins.
-                            if ((String.Compare(item.ytPx1Z(), destinationField.Trim(), true, CultureInfo.InvariantCulture) == 0) ||
-                                (String.Compare(item.ytPx1Z().Replace(u.xg(), u.xh()), destinationField, true, CultureInfo.InvariantCulture) == 0))
+                            if ((String.Compare(item.GetDisplayName(), destinationField.Trim(), true, CultureInfo.InvariantCulture) == 0) ||
+                                (String.Compare(item.GetDisplayName().Replace(u.xg(), u.xh()), destinationField, true, CultureInfo.InvariantCulture) == 0))
                             {
                                 cabField = item;
                                 break;
@@ -375,12 +375,12 @@ namespace ListUpdaterEngine
             {
                 // The folder path and the dn path are both built from the given log path by
                 // appending fixed suffixes.
-                vnGfXZ = activityLogPath + u.wv();
+                taskLogFolder = activityLogPath + u.wv();
                 dn = activityLogPath + u.ww();
                 
-                if (!Directory.Exists(vnGfXZ))
+                if (!Directory.Exists(taskLogFolder))
                 {
-                    Directory.CreateDirectory(vnGfXZ);
+                    Directory.CreateDirectory(taskLogFolder);
                 }
 
                 string delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
@@ -393,19 +393,19 @@ namespace ListUpdaterEngine
 
                 // The file is overwritten, not appended, and written as UTF-16. The header has
                 // eight columns, in the same order as the values written in ZmeCY and YvqDpZ.
-                gj = new StreamWriter(vnGfXZ + u.wx(), false, Encoding.Unicode);
+                gj = new StreamWriter(taskLogFolder + u.wx(), false, Encoding.Unicode);
                 gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
                             + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
                 gj.Flush();
 
-                gk = new StreamWriter(vnGfXZ + u.xd(), false, Encoding.Unicode);
+                gk = new StreamWriter(taskLogFolder + u.xd(), false, Encoding.Unicode);
                 gk.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
                                + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
                 gk.Flush();
 
                 // The problematic items file gets no header here. Its header depends on the row's
                 // columns and is written by lq on the first row.
-                gl = new StreamWriter(vnGfXZ + u.xe(), false, Encoding.Unicode);
+                gl = new StreamWriter(taskLogFolder + u.xe(), false, Encoding.Unicode);
                 
                 // This marks that the problematic file header is still pending.
                 gn = true;
@@ -558,18 +558,18 @@ namespace ListUpdaterEngine
                     // 120 gives 0.3083, then 0.31, then 31.
                     if ((awv >= 0) && (awv <= awu) && (awu > 0))
                     {
-                        j1TU1Z = (int)(Math.Round(awv / awu, 2) * 100);
+                        currentStepPercent = (int)(Math.Round(awv / awu, 2) * 100);
                     }
                     else
                     {
                         // A zero total, a negative count, or a count above the total is reported
                         // as 100 percent.
-                        j1TU1Z = 100;
+                        currentStepPercent = 100;
                     }
                 }
                 catch (Exception)
                 {
-                    j1TU1Z = 0;
+                    currentStepPercent = 0;
                 }
             }
         }
@@ -707,7 +707,7 @@ namespace ListUpdaterEngine
         {
             SYKVk = 0d;
             hg = 0d;
-            VQ4KzZ = 0;
+            handledItemCount = 0;
             WgTMFZ = 0;
             hh = 0;
             hi = 0;
@@ -737,12 +737,12 @@ namespace ListUpdaterEngine
                 if (hr)
                 {
                     // Overall progress equals the completed share plus this step's percentage
-                    // divided by hq. For example, with NEChGZ 2, hp 25, j1TU1Z 50 and hq 4, the
+                    // divided by hq. For example, with percentPerStep 2, hp 25, currentStepPercent 50 and hq 4, the
                     // result is 62.5, which is reported as 62.
-                    Wu0LBZ = NEChGZ * hp + (j1TU1Z / (double)hq);
+                    Wu0LBZ = percentPerStep * hp + (currentStepPercent / (double)hq);
                 }
                 activity = XPmaEZ;
-                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, j1TU1Z, (int)Wu0LBZ);
+                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, currentStepPercent, (int)Wu0LBZ);
             }
             catch (Exception ex)
             {
@@ -771,7 +771,7 @@ namespace ListUpdaterEngine
                         // instead of from item values.
                         if (sitem.Equals(fq.__n146b601a6eddf6b8feebfbba()))
                         {
-                            he = fq.KsvQaZ().__n35486bd99d56c30be7b46863();
+                            he = fq.GetWeb().__n35486bd99d56c30be7b46863();
                             hf = fq.BYp5WZ();
                             hd = fq.__nb51a80b70327edd44be69cbd().ToString();
                         }
@@ -843,7 +843,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Library settings of the task
         /// </summary>
-        public Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings aww { get { return KBiSCZ; } }
+        public Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings aww { get { return logDataSet; } }
 
         /// <summary>
         /// Create empty library settings
@@ -851,15 +851,15 @@ namespace ListUpdaterEngine
         private void lt()
         {
             // The table fields below point into the new dataset, so they must be refreshed
-            // whenever KBiSCZ is replaced.
-            KBiSCZ = new Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings();
+            // whenever logDataSet is replaced.
+            logDataSet = new Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings();
 
-            gt = KBiSCZ.ExportLibraryPair;
-            Q1G7D = KBiSCZ.Library;
-            UwP4Y = KBiSCZ.AssociatedField;
-            lOsF0Z = KBiSCZ.ContentType;
-            gu = KBiSCZ.LibraryColumn;
-            gv = KBiSCZ.ExternalContentType;
+            gt = logDataSet.ExportLibraryPair;
+            Q1G7D = logDataSet.Library;
+            UwP4Y = logDataSet.AssociatedField;
+            lOsF0Z = logDataSet.ContentType;
+            gu = logDataSet.LibraryColumn;
+            gv = logDataSet.ExternalContentType;
         }
 
         /// <summary>
@@ -877,7 +877,7 @@ namespace ListUpdaterEngine
                 if ((e != null) && (e.awe.Keys.Count > 0))
                 {
                     listWebService = new Pelvera.DocKIT.AllList.Updating.ListManagement.Lists();
-                    listWebService.Url = e.avz.KsvQaZ().__n35486bd99d56c30be7b46863() + u.vt();
+                    listWebService.Url = e.avz.GetWeb().__n35486bd99d56c30be7b46863() + u.vt();
                     listWebService.Credentials = cred;
 
                     xDoc = new System.Xml.XmlDocument();
@@ -1024,7 +1024,7 @@ namespace ListUpdaterEngine
                         // the same filter FillRuleRow uses.
                         if (field.q4CKF())
                         {
-                            gu.AddLibraryColumnRow(librowItem, field.ytPx1Z(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());
+                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());
                         }
                     }
                 }
@@ -1072,7 +1072,7 @@ namespace ListUpdaterEngine
                                 cabitem = fp.lzLcFZ[item];
                                 if (cabitem != null)
                                 {
-                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.ytPx1Z(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
+                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
                                 }
                                 else
                                 {

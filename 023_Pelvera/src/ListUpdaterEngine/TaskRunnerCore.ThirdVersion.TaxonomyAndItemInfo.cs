@@ -27,7 +27,7 @@ namespace ListUpdaterEngine {
                     // single-value field then rejects the input with an error and writes nothing.
                     // A leading ';' passes this check and is looked up as part of the label.
                     if (trimmed.IndexOf(';') > 0) {
-                        error = string.Concat(u.apm(), field.ytPx1Z(), u.ajk());
+                        error = string.Concat(u.apm(), field.GetDisplayName(), u.ajk());
                     } else if (fs != null && fs.axc) {
                         Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = Sbt2FZ(field, trimmed, lcid);
                         if (term == null && field.CZrFY()) {
@@ -49,7 +49,7 @@ namespace ListUpdaterEngine {
                             lookupValue = string.Concat(wssId, u.ajs(), termValue);
                         } else if (string.IsNullOrEmpty(error)) {
                             notFound = trimmed;
-                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.ytPx1Z(), u.apq() });
+                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.GetDisplayName(), u.apq() });
                         }
                         // A creation failure sets error, so nothing is written. An unresolved term
                         // leaves lookupValue empty, so nothing is written either.
@@ -66,10 +66,10 @@ namespace ListUpdaterEngine {
                                 // value goes to the field's own name, the label-and-GUID text to
                                 // the second field name. If the first write throws, the second is
                                 // skipped and the failure is only logged, not returned.
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else if ((object)field != null) {
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine {
                             lookupValue = string.Concat(wssId, u.ajs(), termValue);
                         } else if (string.IsNullOrEmpty(error)) {
                             notFound = trimmed;
-                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.ytPx1Z(), u.apq() });
+                            error = string.Concat(new string[] { u.axw(), notFound, u.app(), field.GetDisplayName(), u.apq() });
                         }
                         if (string.IsNullOrEmpty(error) && !string.IsNullOrEmpty(lookupValue)) {
                             try {
@@ -99,14 +99,14 @@ namespace ListUpdaterEngine {
                                 if (wssId == -1 && !fo.Contains(field)) {
                                     fo.Add(field);
                                 }
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else {
-                        error = string.Concat(u.apu(), field.ytPx1Z(), u.ajk());
+                        error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), ex.Message);
@@ -121,7 +121,7 @@ namespace ListUpdaterEngine {
                     string trimmed = value.Trim();
                     // For this one field name, the value is written to a different column with a
                     // fixed prefix. No term lookup happens.
-                    if (field.d6vDpZ().Equals(u.apv(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                    if (field.GetInternalName().Equals(u.apv(), System.StringComparison.InvariantCultureIgnoreCase)) {
                         uqd8VZ(listItem, u.apw(), string.Concat(u.alb(), trimmed));
                     } else if (fs != null && fs.axc) {
                         // Empty entries are dropped, so "A;;B" and "A;B;" both give two labels.
@@ -166,19 +166,19 @@ namespace ListUpdaterEngine {
                                 if (wssId == -1 && !fo.Contains(field)) {
                                     fo.Add(field);
                                 }
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         // This runs after the write attempt and overwrites error.
                         // Invalid-character labels take precedence over not-found labels, and both
                         // replace any exception message set in the loop.
                         if (!string.IsNullOrEmpty(invalid)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.apz(), invalid);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.apz(), invalid);
                         } else if (!string.IsNullOrEmpty(notFound)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.aqa(), notFound);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.aqa(), notFound);
                         }
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
@@ -210,19 +210,19 @@ namespace ListUpdaterEngine {
                                 if (wssId == -1 && !fo.Contains(field)) {
                                     fo.Add(field);
                                 }
-                                id(listItem, field.d6vDpZ(), lookupValue);
+                                id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
                             } catch (System.Exception ex) {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.ytPx1Z(), ex.Message });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         if (!string.IsNullOrEmpty(invalid)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.apz(), invalid);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.apz(), invalid);
                         } else if (!string.IsNullOrEmpty(notFound)) {
-                            error = string.Concat(u.apy(), field.ytPx1Z(), u.aqa(), notFound);
+                            error = string.Concat(u.apy(), field.GetDisplayName(), u.aqa(), notFound);
                         }
                     } else {
-                        error = string.Concat(u.apu(), field.ytPx1Z(), u.ajk());
+                        error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.apd(), u.apr(), ex.Message);
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                             parentPath = text.Substring(0, separatorIndex).Trim();
                         }
                     }
-                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.d6vDpZ(), label, lcid);
+                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), label, lcid);
                     if (terms != null && terms.Length > 0) {
                         if (hasPath) {
                             foreach (Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term in terms) {
@@ -319,7 +319,7 @@ namespace ListUpdaterEngine {
                 string parentId = field.KQ05a();
                 bool canCreate = true;
                 bool hasInvalidChars = false;
-                int lcid = field.xmaZdZ().__nc42249396cb3145d78cca72c();
+                int lcid = field.GetList().__nc42249396cb3145d78cca72c();
                 try {
                     foreach (string part in parts) {
                         // Any part containing one of these characters rejects the whole path
@@ -363,7 +363,7 @@ namespace ListUpdaterEngine {
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = fs.rjzlR(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.d6vDpZ(), new System.Guid(parentId), missingPath);
+                        created = fs.rjzlR(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), new System.Guid(parentId), missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;
@@ -485,7 +485,7 @@ namespace ListUpdaterEngine {
         private void MtVniZ(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a file) {
             y0wycZ = "";
             eh = 0d;
-            YU5yFZ = System.DateTime.Now;
+            createdDate = System.DateTime.Now;
             ei = System.DateTime.Now;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
@@ -495,7 +495,7 @@ namespace ListUpdaterEngine {
             try {
                 if (file.__ncaf97de34d89f8a7e0b0c006()) {
                     eh = file.__naca6d4e37debfe7d592652fd();
-                    YU5yFZ = file.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = file.__n0fc594b1c5bd7c30c6eac959();
                     ei = file.__nd0fc033fe0615cbd05cb88c8();
                     ew = file.RpBinZ();
                     // The text after the last '.' is used: "report.docx" gives "docx". With no
@@ -518,7 +518,7 @@ namespace ListUpdaterEngine {
         private void ZOFov(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item) {
             y0wycZ = "";
             eh = 0d;
-            YU5yFZ = System.DateTime.Now;
+            createdDate = System.DateTime.Now;
             ei = System.DateTime.Now;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
@@ -529,7 +529,7 @@ namespace ListUpdaterEngine {
                 if (item.__ncaf97de34d89f8a7e0b0c006()) {
                     // The size stays 0 for list items.
                     eh = 0d;
-                    YU5yFZ = item.__n0fc594b1c5bd7c30c6eac959();
+                    createdDate = item.__n0fc594b1c5bd7c30c6eac959();
                     ei = item.__nd0fc033fe0615cbd05cb88c8();
                     ew = item.BYp5WZ();
                     y0wycZ = ew.Substring(ew.LastIndexOf('.') + 1, ew.Length - (ew.LastIndexOf('.') + 1));

@@ -288,7 +288,7 @@ namespace ListUpdaterEngine
 
                         // The override values are written only for folders, and never when the
                         // status is being reset.
-                        if (Item.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && _MdRule.Metadata.FolderContentApprovalStatus != ContentApprovalStatusOptions.ResetStatus)
+                        if (Item.GetWeb().__n3bb7b983834f2523ff7a01f9() && _MdRule.Metadata.FolderContentApprovalStatus != ContentApprovalStatusOptions.ResetStatus)
                         {
                             if (isFolder)
                             {
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
                         {
                             if (metaData.q4CKF())
                             {
-                                if (_metadataColumnsList.__n52f93d682d7c9df3b8bd9705.Contains(metaData.d6vDpZ()))
+                                if (_metadataColumnsList.__n52f93d682d7c9df3b8bd9705.Contains(metaData.GetInternalName()))
                                 {
                                     if (metaData.GetDefaultValue() == string.Empty)
                                     {
@@ -412,7 +412,7 @@ namespace ListUpdaterEngine
                                         {
                                             if (Item != null)
                                             {
-                                                if (UsedByOtherConColumn(Item, metaData.d6vDpZ()))
+                                                if (UsedByOtherConColumn(Item, metaData.GetInternalName()))
                                                 {
                                                     _hasConflictingColumns = true;
 
@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
 
                                                     // Each entry ends with a newline, so the check above
                                                     // only matters for text that was added elsewhere.
-                                                    _UpdateStatus += "+ " + metaData.ytPx1Z() + Environment.NewLine;
+                                                    _UpdateStatus += "+ " + metaData.GetDisplayName() + Environment.NewLine;
                                                     _metadataRuleResult = _metadataRuleResult || (_UpdateStatus != string.Empty);
                                                 }
                                             }
@@ -1030,7 +1030,7 @@ namespace ListUpdaterEngine
                 _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
                 UpdateColumnNames(File);
 
-                if (_dockitListManagement.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
+                if (_dockitListManagement.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
                 {
                     libraryItem = GetMetadataUpdateDetails(File);
 
@@ -1364,7 +1364,7 @@ namespace ListUpdaterEngine
             {
                 if (_MappingColumn != null)
                 {
-                    if (String.Compare(_MdRule.Metadata.ReferenceColumn, _MappingColumn.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0)
+                    if (String.Compare(_MdRule.Metadata.ReferenceColumn, _MappingColumn.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0)
                     {
                         switch (_ItemAction)
                         {

@@ -68,7 +68,7 @@ Namespace ReferenceSelection
             Return listData
         End Function
 
-        Public Function xmaZdZ() As ListDataResult
+        Public Function GetList() As ListDataResult
             Return listData
         End Function
     End Class
@@ -83,10 +83,6 @@ Namespace ReferenceSelection
         End Sub
 
         Public Function GetDisplayName() As String
-            Return displayName
-        End Function
-
-        Public Function ytPx1Z() As String
             Return displayName
         End Function
     End Class

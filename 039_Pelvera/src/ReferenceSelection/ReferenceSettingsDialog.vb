@@ -469,7 +469,7 @@ Partial Public Class ReferenceSettingsDialog
                     Me.currentList = CType(response, ListDataResult)
                 Case RemoteObjectType.Form
                     Me.SWwCbZ = CType(response, RemoteListResultWithFields)
-                    Me.currentList = Me.SWwCbZ.xmaZdZ()
+                    Me.currentList = Me.SWwCbZ.GetList()
                 Case Else
                     MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
                                     AppHost.eWkNW().ProductName, _
@@ -484,7 +484,7 @@ Partial Public Class ReferenceSettingsDialog
                 If Me.currentList.__nec6e1c77fb34b500939e1aa0() IsNot Nothing Then
                     Dim field As ReferenceItem
                     For Each field In Me.currentList.__nec6e1c77fb34b500939e1aa0()
-                        Me.AvailableFieldsListBox.Items.Add(field.ytPx1Z())
+                        Me.AvailableFieldsListBox.Items.Add(field.GetDisplayName())
                     Next
                     ' The list is sorted and uses MultiSimple selection, so this preselects the
                     ' alphabetically first field.

@@ -181,28 +181,28 @@ namespace App.Importing
 							storedValue = ImportMessages.cfu() + message;
 							// The item receives the bare message, while storedValue gets the
 							// cfu-prefixed form used only in the error log.
-							file.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), message);
+							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
 						}
-						else if (!(String.Equals(currentField.ytPx1Z(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cfv(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cfw(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.avw(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbr(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cfx(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.awh(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.d6vDpZ(), ImportMessages.cbo(), StringComparison.InvariantCultureIgnoreCase)))
+						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cfv(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cfw(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.avw(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbr(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cfx(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.awh(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetInternalName(), ImportMessages.cbo(), StringComparison.InvariantCultureIgnoreCase)))
 						{
 							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
 							// For the three cfy/cfz/cga types, the field is marked Local before
 							// the value is converted, so stored dates are read as local time.
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
-								file.__na8e3d726f580eb7071e9ef5a(currentField.d6vDpZ(), System.DateTimeKind.Local);
+								file.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
-							file.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), storedValue);
+							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
@@ -210,7 +210,7 @@ namespace App.Importing
 						// On failure the exception text becomes the return value, so callers must
 						// not assume a non-empty result means success.
 						result = ex.Message;
-						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgb(), new System.Object[] { itemName, currentField.ytPx1Z(), storedValue, ex.Message });
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgb(), new System.Object[] { itemName, currentField.GetDisplayName(), storedValue, ex.Message });
 					}
 					return result;
 				}
@@ -236,28 +236,28 @@ namespace App.Importing
 								result = result + ImportMessages.cft();
 							}
 							storedValue = ImportMessages.cfu() + message;
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), message);
+							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
 						}
-						else if (!(String.Equals(currentField.ytPx1Z(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cgc(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cgd(), StringComparison.InvariantCultureIgnoreCase) ||
-							String.Equals(currentField.ytPx1Z(), ImportMessages.cge(), StringComparison.InvariantCultureIgnoreCase)))
+						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cbq(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cgc(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cgd(), StringComparison.InvariantCultureIgnoreCase) ||
+							String.Equals(currentField.GetDisplayName(), ImportMessages.cge(), StringComparison.InvariantCultureIgnoreCase)))
 						{
 							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
-								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.d6vDpZ(), System.DateTimeKind.Local);
+								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), storedValue);
+							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
 					{
 						result = ex.Message;
-						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgf(), new System.Object[] { itemName, currentField.ytPx1Z(), storedValue, ex.Message });
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.cgf(), new System.Object[] { itemName, currentField.GetDisplayName(), storedValue, ex.Message });
 					}
 				}
 			}
@@ -560,7 +560,7 @@ namespace App.Importing
 				{
 					ContentModel.ContentFile file = null;
 					file = currentItem as ContentModel.ContentFile;
-					identity = ((ContentModel.ContentFile)currentItem).xmaZdZ();
+					identity = ((ContentModel.ContentFile)currentItem).GetList();
 					foreach (ContentModel.ContentTypeId candidate in identity.__nbdad10256f4eaa36bf307de3())
 					{
 						if (String.Compare(candidate.__ne4a280d20f0fb19bff4121a7, name.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
@@ -568,11 +568,11 @@ namespace App.Importing
 							// For files, candidates whose id starts with the bpf prefix are
 							// rejected; the item branch below requires the opposite, so the same
 							// name can be valid for one kind and refused for the other.
-							if (!candidate.xRXJGZ.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
+							if (!candidate.Id.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								contentType = candidate;
-								currentTargetField.GetCompiledValue(contentType.xRXJGZ, ref name, ref resolvedValue, false);
-								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.d6vDpZ(), resolvedValue);
+								currentTargetField.GetCompiledValue(contentType.Id, ref name, ref resolvedValue, false);
+								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{
@@ -588,21 +588,21 @@ namespace App.Importing
 				{
 					ContentModel.ContentItem contentItem = null;
 					contentItem = currentItem as ContentModel.ContentItem;
-					identity = ((ContentModel.ContentItem)currentItem).xmaZdZ();
+					identity = ((ContentModel.ContentItem)currentItem).GetList();
 					foreach (ContentModel.ContentTypeId candidate in identity.__nbdad10256f4eaa36bf307de3())
 					{
 						if (String.Compare(candidate.__ne4a280d20f0fb19bff4121a7, name.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 						{
-							if (candidate.xRXJGZ.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
+							if (candidate.Id.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								contentType = candidate;
 								// Items write two fields: the source field gets the matched
 								// display name and the target field its id; name and resolvedValue
 								// are reused as scratch refs between the two calls.
 								currentSourceField.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.d6vDpZ(), resolvedValue);
-								currentTargetField.GetCompiledValue(contentType.xRXJGZ, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.d6vDpZ(), resolvedValue);
+								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.GetInternalName(), resolvedValue);
+								currentTargetField.GetCompiledValue(contentType.Id, ref name, ref resolvedValue, false);
+								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{

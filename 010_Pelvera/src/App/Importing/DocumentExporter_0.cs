@@ -98,7 +98,7 @@ namespace App.Importing
 							// The first branch is taken only when the source type starts with the
 							// value from bpe(), eq is set and its flag is on, and the response
 							// carries a body. Only this branch can set isUnderLimitLevel.
-							if (fileSystemInfo != null && fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && eq != null && eq.cwg && isLimitExists != false)
+							if (fileSystemInfo != null && fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && eq != null && eq.cwg && isLimitExists != false)
 							{
 								try
 								{
@@ -107,11 +107,11 @@ namespace App.Importing
 									// method.
 									if (eq != null && eq.cwf && fa.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Hosted)
 									{
-										isImported = eq.aha(spTargetItem.__nd8854e557838932bfe799d76().RelativeUrl, fileSystemInfo.xRXJGZ, spTargetItem.RpBinZ(), true);
+										isImported = eq.aha(spTargetItem.__nd8854e557838932bfe799d76().RelativeUrl, fileSystemInfo.Id, spTargetItem.RpBinZ(), true);
 									}
 									else
 									{
-										isImported = spTargetItem.__n7bf6b133ee96f69c07841dbc(fileSystemInfo.xRXJGZ);
+										isImported = spTargetItem.__n7bf6b133ee96f69c07841dbc(fileSystemInfo.Id);
 									}
 								}
 								catch (Exception docSetError)
@@ -132,13 +132,13 @@ namespace App.Importing
 									// bpf() when the source type is missing or does not start with
 									// bpf(), and also when it starts with bpe() but the response
 									// has no body.
-									if (fileSystemInfo != null && fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
+									if (fileSystemInfo != null && fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
 									{
-										if (fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+										if (fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
 										{
 											if (isLimitExists)
 											{
-												startImportPath = fileSystemInfo.xRXJGZ;
+												startImportPath = fileSystemInfo.Id;
 											}
 											else
 											{
@@ -147,7 +147,7 @@ namespace App.Importing
 										}
 										else
 										{
-											startImportPath = fileSystemInfo.xRXJGZ;
+											startImportPath = fileSystemInfo.Id;
 										}
 									}
 									else
@@ -170,11 +170,11 @@ namespace App.Importing
 									{
 										// The extra call on the target runs only when the request
 										// manager's level, cast to int, is at least 2.
-										if ((int) spIdentity.KsvQaZ().RequestManager.xFLKoZ() >= 2)
+										if ((int) spIdentity.GetWeb().RequestManager.xFLKoZ() >= 2)
 										{
 											spTargetItem.__nbcc0a91c7bd58cc4d081c7cc();
 										}
-										if (fileSystemInfo != null && !fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
+										if (fileSystemInfo != null && !fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase))
 										{
 											try
 											{
@@ -259,7 +259,7 @@ namespace App.Importing
 					{
 						// This condition decides the log tag and priority. Priority 20 marks the
 						// plain-success cases, and priority 1 marks the processed or limit cases.
-						if (fileSystemInfo != null && fileSystemInfo.xRXJGZ.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && isLimitExists != false)
+						if (fileSystemInfo != null && fileSystemInfo.Id.StartsWith(Export.Data.ImportMessages.bpe(), StringComparison.InvariantCultureIgnoreCase) && isLimitExists != false)
 						{
 							if (isUnderLimitLevel)
 							{
@@ -390,7 +390,7 @@ namespace App.Importing
 				spCtxFullPath = spCtxObject.Title;
 				spCtxValue = spCtxObject.Mode;
 				webObj = currentMigObject as __n9571a7e38acef1757c493517.ContentFile;
-				identity = webObj.xmaZdZ();
+				identity = webObj.GetList();
 				// When file import is disallowed, the method returns early. This return also skips
 				// the progress report and the disposal further down.
 				if (!CanImportFiles)
@@ -627,7 +627,7 @@ namespace App.Importing
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountMigratedItem(itemId, webObj.xmaZdZ().__na125081a0ea7a5c88b26f709(), 0);
+								CountMigratedItem(itemId, webObj.GetList().__na125081a0ea7a5c88b26f709(), 0);
 							}
 							else
 							{
@@ -645,7 +645,7 @@ namespace App.Importing
 							if (Iok3gZ)
 							{
 								WriteEntryLine(retObj.Result);
-								CountFailedItem(itemId, lstObj.xmaZdZ().__na125081a0ea7a5c88b26f709(), false);
+								CountFailedItem(itemId, lstObj.GetList().__na125081a0ea7a5c88b26f709(), false);
 							}
 							else
 							{
@@ -721,7 +721,7 @@ namespace App.Importing
 				if (typeof(__n9571a7e38acef1757c493517.ContentFile).Equals(migObj.Envelope.GetType()))
 				{
 					webObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentFile;
-					identity = webObj.xmaZdZ();
+					identity = webObj.GetList();
 					strVl = Export.Data.ImportMessages.bog();
 					// Column index 7 of the source rows is read directly. If the array has fewer
 					// than 8 entries, this throws and the outer catch sets priority -15.
@@ -812,7 +812,7 @@ namespace App.Importing
 				else if (typeof(__n9571a7e38acef1757c493517.ContentItem).Equals(migObj.Envelope.GetType()))
 				{
 					lstObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentItem;
-					identity = lstObj.xmaZdZ();
+					identity = lstObj.GetList();
 					strVl = Export.Data.ImportMessages.bol();
 					if (!lstObj.__ncaf97de34d89f8a7e0b0c006())
 					{

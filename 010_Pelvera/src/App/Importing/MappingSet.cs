@@ -44,7 +44,7 @@ namespace App.Importing
         /// classifies them when columns is null. Mode zero with ImportSelected only classifies
         /// fields. Any other mode uses the user mappings in settings: with ImportSelected they are
         /// used alone, otherwise after source columns. Each path records special fields, processed
-        /// names and unmapped fields, and reports progress through ProcessManager.luoRLZ.
+        /// names and unmapped fields, and reports progress through ProcessManager.ActivityLog.
         /// </summary>
         public MappingSet(FileIdentity identity, System.Collections.Generic.List<System.Data.DataColumn> columns, ColumnMappingSettings columnSettings, Pelvera.DocKIT.Controls.MappingSettings settings, string source, string target)
         {
@@ -154,7 +154,7 @@ namespace App.Importing
                                     {
                                         // The query is lazy: it runs when Count() is called and
                                         // again for each First(). A column matches when its name
-                                        // equals ytPx1Z() ignoring case, or equals ytPx1Z() with
+                                        // equals GetDisplayName() ignoring case, or equals GetDisplayName() with
                                         // every buq() replaced by bxa(). That test is the
                                         // current-culture, case-insensitive String.Compare.
                                         // Columns named п() or р() never match, compared in
@@ -162,26 +162,26 @@ namespace App.Importing
                                         // columns order is used.
                                         IEnumerable<ColumnPair<DataColumn, CacheKey>>
                                             columnMatches =
-                                            from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.ytPx1Z(), theColumn.ColumnName, true) == 0 || String.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
+                                            from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.GetDisplayName(), theColumn.ColumnName, true) == 0 || String.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
                                             select new ColumnPair<DataColumn, CacheKey>(theColumn, listField);
 
-                                        // A field whose d6vDpZ() equals
-                                        // __n33dd9be01c7f2c7e64f0c2fe() has its d6vDpZ() recorded
+                                        // A field whose GetInternalName() equals
+                                        // __n33dd9be01c7f2c7e64f0c2fe() has its GetInternalName() recorded
                                         // here, before the dIif0 check for the same field, so that
                                         // check then excludes it. List.Contains uses ordinal,
                                         // case-sensitive equality, so names that differ only in
                                         // case are treated as different.
                                         if (
-                                            listField.d6vDpZ() ==
+                                            listField.GetInternalName() ==
                                                 listField.__n33dd9be01c7f2c7e64f0c2fe()
                                                 &&
                                                 !processedNames.Contains(
-                                                    listField.d6vDpZ()
+                                                    listField.GetInternalName()
                                                 )
                                         )
                                         {
                                             processedNames.Add(
-                                                listField.d6vDpZ()
+                                                listField.GetInternalName()
                                             );
                                         }
 
@@ -248,7 +248,7 @@ namespace App.Importing
                                             }
                                         }
 
-                                        // Special-field detection compares d6vDpZ() ordinally and
+                                        // Special-field detection compares GetInternalName() ordinally and
                                         // case-sensitively. The three cases are exclusive for one
                                         // field, but across fields the last match wins: aee,
                                         // sdTYiZ and aef hold the last matching field, or stay
@@ -260,7 +260,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -273,7 +273,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -286,7 +286,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -306,7 +306,7 @@ namespace App.Importing
                                             // from the last field processed: awl() on success
                                             // here, awn() from the catch below.
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -342,7 +342,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -355,9 +355,9 @@ namespace App.Importing
 
 
                                         // A field enters dIif0 only when all of these hold:
-                                        // __nebf296fcac8fda7c76028b0c() is true, its d6vDpZ() is
+                                        // __nebf296fcac8fda7c76028b0c() is true, its GetInternalName() is
                                         // not a reserved name (ignoring case), it is not in aeg,
-                                        // its d6vDpZ() is not in processedNames, and it is not
+                                        // its GetInternalName() is not in processedNames, and it is not
                                         // listed already. This check must come after the aeg and
                                         // processedNames updates for the same field, or mapped
                                         // fields would also be reported as unmapped.
@@ -368,7 +368,7 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
@@ -378,7 +378,7 @@ namespace App.Importing
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -392,9 +392,9 @@ namespace App.Importing
                                     catch (Exception ex)
                                     {
                                         // Per-field catch: a failing field is logged with its
-                                        // ytPx1Z() and the loop moves on to the next field. No
+                                        // GetDisplayName() and the loop moves on to the next field. No
                                         // failure flag is set in this mode.
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awo(), new object[] { listField.ytPx1Z(), ex.Message });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awo(), new object[] { listField.GetDisplayName(), ex.Message });
                                     }
                                 }
                             }
@@ -414,20 +414,20 @@ namespace App.Importing
                                     {
                                         if (
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                                 ==
                                             listField
                                                 .__n33dd9be01c7f2c7e64f0c2fe()
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                         )
                                         {
                                             processedNames.Add(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             );
                                         }
 
@@ -438,7 +438,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -451,7 +451,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -464,7 +464,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -480,7 +480,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -513,7 +513,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -532,14 +532,14 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -557,7 +557,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -570,7 +570,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -583,7 +583,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -599,7 +599,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -632,7 +632,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -645,7 +645,7 @@ namespace App.Importing
                                     }
                                     catch (Exception ex)
                                     {
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awp(), new object[] { listField.ytPx1Z(), ex.Message });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awp(), new object[] { listField.GetDisplayName(), ex.Message });
                                     }
                                 }
                             }
@@ -667,19 +667,19 @@ namespace App.Importing
                                 {
                                     if (
                                         listField
-                                            .d6vDpZ() ==
+                                            .GetInternalName() ==
                                             listField
                                                 .__n33dd9be01c7f2c7e64f0c2fe()
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                     )
                                     {
                                         processedNames.Add(
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                         );
                                     }
 
@@ -690,7 +690,7 @@ namespace App.Importing
                                             String
                                                 .Equals(
                                                     listField
-                                                        .d6vDpZ(),
+                                                        .GetInternalName(),
                                                     ImportMessages
                                                         .Л()
                                                 )
@@ -703,7 +703,7 @@ namespace App.Importing
                                             String
                                                 .Equals(
                                                     listField
-                                                        .d6vDpZ(),
+                                                        .GetInternalName(),
                                                     ImportMessages
                                                         .awi()
                                                 )
@@ -716,7 +716,7 @@ namespace App.Importing
                                             String
                                                 .Equals(
                                                     listField
-                                                        .d6vDpZ(),
+                                                        .GetInternalName(),
                                                     ImportMessages
                                                         .awj()
                                                 ) &&
@@ -732,7 +732,7 @@ namespace App.Importing
                                         }
 
                                         ProcessManager.
-                                            luoRLZ
+                                            ActivityLog
                                             .UpdateTaskLibraryActivity
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -765,7 +765,7 @@ namespace App.Importing
 
 
                                         ProcessManager.
-                                            luoRLZ
+                                            ActivityLog
                                             .UpdateTaskLibraryActivity
                                             (
                                                 Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -784,14 +784,14 @@ namespace App.Importing
                                         !System.Linq.Enumerable.Contains(
                                             reservedNames,
                                             listField
-                                                .d6vDpZ(),
+                                                .GetInternalName(),
                                             StringComparer
                                                 .InvariantCultureIgnoreCase
                                         )
                                         &&
                                         !processedNames.Contains(
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                         )
                                         &&
                                         !dIif0
@@ -804,7 +804,7 @@ namespace App.Importing
                                 }
                                 catch (Exception ex)
                                 {
-                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awq(), new object[] { listField.ytPx1Z(), ex.Message });
+                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awq(), new object[] { listField.GetDisplayName(), ex.Message });
                                 }
                             }
                         }
@@ -838,19 +838,19 @@ namespace App.Importing
                                     {
                                         if (
                                             listField
-                                                .d6vDpZ() ==
+                                                .GetInternalName() ==
                                                 listField
                                                     .__n33dd9be01c7f2c7e64f0c2fe()
                                                 &&
                                                 !processedNames.Contains(
                                                     listField
-                                                        .d6vDpZ()
+                                                        .GetInternalName()
                                                 )
                                         )
                                         {
                                             processedNames.Add(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             );
                                         }
 
@@ -864,7 +864,7 @@ namespace App.Importing
 
 
                                         // A mapping matches only when its Destination equals
-                                        // ytPx1Z() under a case-insensitive comparison. Only the
+                                        // GetDisplayName() under a case-insensitive comparison. Only the
                                         // first matching entry in ColumnMapping.Columns order is
                                         // used. mappingSettings and its ColumnMapping are
                                         // dereferenced without a check, so they must be set in
@@ -875,7 +875,7 @@ namespace App.Importing
                                                 MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>
                                             >
                                             mappingMatches =
-                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.ytPx1Z(), theMapping.Destination, true) == 0 || String.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && String.Compare(theMapping.Destination, listField.ytPx1Z(), true) == 0)
+                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.GetDisplayName(), theMapping.Destination, true) == 0 || String.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && String.Compare(theMapping.Destination, listField.GetDisplayName(), true) == 0)
                                             select new MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>(theMapping, listField);
 
                                         if (
@@ -1089,7 +1089,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -1102,7 +1102,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -1115,7 +1115,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -1131,7 +1131,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1164,7 +1164,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1185,7 +1185,7 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
@@ -1195,7 +1195,7 @@ namespace App.Importing
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -1208,7 +1208,7 @@ namespace App.Importing
                                     }
                                     catch (Exception ex)
                                     {
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awx(), new object[] { listField.ytPx1Z(), ex.Message });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awx(), new object[] { listField.GetDisplayName(), ex.Message });
                                     }
                                 }
                             }
@@ -1229,20 +1229,20 @@ namespace App.Importing
                                     {
                                         if (
                                             listField
-                                                .d6vDpZ()
+                                                .GetInternalName()
                                                 ==
                                             listField
                                                 .__n33dd9be01c7f2c7e64f0c2fe()
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                         )
                                         {
                                             processedNames.Add(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             );
                                         }
 
@@ -1268,7 +1268,7 @@ namespace App.Importing
                                         {
                                             IEnumerable<ColumnPair<DataColumn, CacheKey>>
                                                 columnMatches =
-                                                from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.ytPx1Z(), theColumn.ColumnName, true) == 0 || String.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
+                                                from theColumn in columns.Cast<DataColumn>().Where(theColumn => (String.Compare(listField.GetDisplayName(), theColumn.ColumnName, true) == 0 || String.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theColumn.ColumnName, true) == 0) && (!string.Equals(theColumn.ColumnName, ImportMessages.п(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(theColumn.ColumnName, ImportMessages.р(), StringComparison.InvariantCultureIgnoreCase)))
                                                 select new ColumnPair<DataColumn, CacheKey>(theColumn, listField);
 
                                             if (columnMatches.Count() > 0)
@@ -1303,7 +1303,7 @@ namespace App.Importing
                                                 MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>
                                             >
                                             mappingMatches =
-                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.ytPx1Z(), theMapping.Destination, true) == 0 || string.Compare(listField.ytPx1Z().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && string.Compare(theMapping.Destination, listField.ytPx1Z(), true) == 0)
+                                            from theMapping in mappingSettings.ColumnMapping.Columns.Cast<Pelvera.DocKIT.Controls.MappingColumns>().Where(theMapping => (String.Compare(listField.GetDisplayName(), theMapping.Destination, true) == 0 || string.Compare(listField.GetDisplayName().Replace(ImportMessages.buq(), ImportMessages.bxa()), theMapping.Destination, true) == 0) && string.Compare(theMapping.Destination, listField.GetDisplayName(), true) == 0)
                                             select new MappingPair<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>(theMapping, listField);
 
 
@@ -1385,12 +1385,12 @@ namespace App.Importing
 
                                             if (columns != null)
                                             {
-                                                DataColumn exactColumn = columns.Find(theColumn => string.Equals(theColumn.ColumnName, listField.ytPx1Z()));
+                                                DataColumn exactColumn = columns.Find(theColumn => string.Equals(theColumn.ColumnName, listField.GetDisplayName()));
 
                                                 if (exactColumn != null)
                                                 {
                                                     // For any mapping type, the column whose name equals
-                                                    // ytPx1Z() exactly (ordinal, case-sensitive) is
+                                                    // GetDisplayName() exactly (ordinal, case-sensitive) is
                                                     // removed from aeo, so the user mapping takes over
                                                     // from the direct column match made earlier for this
                                                     // field. A column that matched only ignoring case,
@@ -1416,7 +1416,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .Л()
                                                     )
@@ -1429,7 +1429,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awi()
                                                     )
@@ -1442,7 +1442,7 @@ namespace App.Importing
                                                 String
                                                     .Equals(
                                                         listField
-                                                            .d6vDpZ(),
+                                                            .GetInternalName(),
                                                         ImportMessages
                                                             .awj()
                                                     ) &&
@@ -1458,7 +1458,7 @@ namespace App.Importing
                                             }
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1491,7 +1491,7 @@ namespace App.Importing
 
 
                                             ProcessManager.
-                                                luoRLZ
+                                                ActivityLog
                                                 .UpdateTaskLibraryActivity
                                                 (
                                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
@@ -1510,7 +1510,7 @@ namespace App.Importing
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
                                                 listField
-                                                    .d6vDpZ(),
+                                                    .GetInternalName(),
                                                 StringComparer
                                                     .InvariantCultureIgnoreCase
                                             )
@@ -1520,7 +1520,7 @@ namespace App.Importing
                                             &&
                                             !processedNames.Contains(
                                                 listField
-                                                    .d6vDpZ()
+                                                    .GetInternalName()
                                             )
                                             &&
                                             !dIif0
@@ -1533,7 +1533,7 @@ namespace App.Importing
                                     }
                                     catch (Exception ex)
                                     {
-                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awy(), new object[] { ex.Message, listField.d6vDpZ() });
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.awy(), new object[] { ex.Message, listField.GetInternalName() });
                                     }
                                 }
                             }
@@ -1557,7 +1557,7 @@ namespace App.Importing
                         if (!columnsReadFailed)
                         {
                             ProcessManager.
-                                luoRLZ
+                                ActivityLog
                                 .UpdateTaskLibraryActivity
                                 (
                                     Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead,
@@ -1571,9 +1571,9 @@ namespace App.Importing
                 }
                 else
                 {
-                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
-                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
                 }
             }
             catch (Exception ex)
@@ -1584,9 +1584,9 @@ namespace App.Importing
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.aun(), ex.Message);
 
 
-                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
-                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.ActivityLog.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
 
                 throw;
@@ -1614,19 +1614,19 @@ namespace App.Importing
         public Dictionary<string, CacheKey> ItemsByAlias { get { return aer; } }
 
         /// <summary>
-        /// Null when no field's d6vDpZ() equals Л(); when several do, it holds the last one in
+        /// Null when no field's GetInternalName() equals Л(); when several do, it holds the last one in
         /// field order.
         /// </summary>
         public CacheKey TitleItem { get { return aee; } }
 
         /// <summary>
-        /// Null when no field's d6vDpZ() equals awi(); when several do, it holds the last one in
+        /// Null when no field's GetInternalName() equals awi(); when several do, it holds the last one in
         /// field order.
         /// </summary>
         public CacheKey SecondaryItem { get { return sdTYiZ; } }
 
         /// <summary>
-        /// Needs both d6vDpZ() equal to awj() and __nb0abfb095c5eae6afe17cf63() equal to awk().
+        /// Needs both GetInternalName() equal to awj() and __nb0abfb095c5eae6afe17cf63() equal to awk().
         /// Null when no field qualifies, otherwise the last qualifying field.
         /// </summary>
         public CacheKey CategoryItem { get { return aef; } }
@@ -1785,7 +1785,7 @@ namespace App.Importing
 
         /// <summary>
         /// Rebuilds SG0O7 from mappingSettings.MetadataSettings. For each option that writes a
-        /// value into a user-chosen column, every field whose ytPx1Z() equals the chosen name
+        /// value into a user-chosen column, every field whose GetDisplayName() equals the chosen name
         /// (invariant culture, ignoring case) is added. Clearing first stops repeated calls from
         /// piling up entries.
         /// </summary>
@@ -1809,7 +1809,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileCreatedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1825,7 +1825,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileModifiedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1841,7 +1841,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderCreatedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1857,7 +1857,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderModifiedDate, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1873,7 +1873,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderCreatedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1889,7 +1889,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderModifiedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1905,7 +1905,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileCreatedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1921,7 +1921,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileModifiedBy, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1937,7 +1937,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentType, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentType, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1953,7 +1953,7 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentType, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentType, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
@@ -1971,13 +1971,13 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
                         else
                         {
-                            if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
+                            if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
                             {
                                 SG0O7.Add(listField);
                             }
@@ -1994,13 +1994,13 @@ namespace App.Importing
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
-                        if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
+                        if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
                         {
                             SG0O7.Add(listField);
                         }
                         else
                         {
-                            if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
+                            if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
                             {
                                 SG0O7.Add(listField);
                             }
@@ -2018,7 +2018,7 @@ namespace App.Importing
 
         /// <summary>
         /// A null field counts as a system column, so callers treat it as excluded. A listed field
-        /// is logged by its ytPx1Z() every time it is queried. A null SG0O7 gives false. The answer
+        /// is logged by its GetDisplayName() every time it is queried. A null SG0O7 gives false. The answer
         /// reflects the last CollectSystemColumns run; SG0O7 starts empty, so before any run every
         /// non-null field gives false.
         /// </summary>
@@ -2028,7 +2028,7 @@ namespace App.Importing
             {
                 if (SG0O7 != null && SG0O7.Contains(listField))
                 {
-                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.auo(), listField.ytPx1Z());
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.auo(), listField.GetDisplayName());
 
                     return true;
                 }

@@ -271,7 +271,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -291,7 +291,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.ё()))
                     {
-                        // The StartsWith test only chooses bs or Qs5LUZ; in both branches the
+                        // The StartsWith test only chooses bs or Contains; in both branches the
                         // marker character is then removed from the value.
                         if (fieldValue.StartsWith(StringTable.ұ()))
                         {
@@ -307,7 +307,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -351,7 +351,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -385,7 +385,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -446,7 +446,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -480,7 +480,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -524,7 +524,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.а()))
                     {
@@ -558,7 +558,7 @@ namespace App.ExportFilters {
                             {
                                 fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                             }
-                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue) });
+                            result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Contains(fieldName, fieldType, fieldValue) });
                         }
                     }
                     else if (string.Equals(operatorText, StringTable.и()))
@@ -660,7 +660,7 @@ namespace App.ExportFilters {
                     {
                         fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                     }
-                    expression = RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue);
+                    expression = RuleExpression.Contains(fieldName, fieldType, fieldValue);
                 }
                 else if (string.Equals(operatorText, StringTable.а()))
                 {
@@ -680,7 +680,7 @@ namespace App.ExportFilters {
                 }
                 else if (string.Equals(operatorText, StringTable.ё()))
                 {
-                    // The StartsWith test chooses bs or Qs5LUZ, and the marker character is
+                    // The StartsWith test chooses bs or Contains, and the marker character is
                     // removed either way.
                     if (fieldValue.StartsWith(StringTable.ұ()))
                     {
@@ -696,7 +696,7 @@ namespace App.ExportFilters {
                         {
                             fieldValue = fieldValue.Replace(StringTable.ұ(), "");
                         }
-                        expression = RuleExpression.Qs5LUZ(fieldName, fieldType, fieldValue);
+                        expression = RuleExpression.Contains(fieldName, fieldType, fieldValue);
                     }
                 }
                 else if (string.Equals(operatorText, StringTable.и()))
@@ -916,7 +916,7 @@ namespace App.ExportFilters {
                 __n9571a7e38acef1757c493517.ColumnDefinition column = FindColumn(columns, lowerInvariant);
                 if (column != null)
                 {
-                    fieldName = column.d6vDpZ();
+                    fieldName = column.GetInternalName();
                     fieldType = column.__nb0abfb095c5eae6afe17cf63();
                 }
                 string str2 = rule.Substring(num2 + 1).Trim();
@@ -1311,11 +1311,11 @@ namespace App.ExportFilters {
             __n9571a7e38acef1757c493517.ColumnDefinition column = null;
             foreach (__n9571a7e38acef1757c493517.ColumnDefinition candidate in columns)
             {
-                if (string.Equals(candidate.d6vDpZ(), name, StringComparison.InvariantCultureIgnoreCase))
+                if (string.Equals(candidate.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase))
                 {
                     return candidate;
                 }
-                if (string.Equals(candidate.ytPx1Z(), name, StringComparison.InvariantCultureIgnoreCase))
+                if (string.Equals(candidate.GetDisplayName(), name, StringComparison.InvariantCultureIgnoreCase))
                 {
                     return candidate;
                 }

@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
                 // b.ar.ux(). The built text is set on the query whatever branch follows.
                 foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mn.p2oXJZ(fieldRefBuilder.ToString());
@@ -347,7 +347,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (persistedViews != null)
                         {
-                            mj.jZmJJZ(mi, collectResult.Vr9RTZ(), 1, persistedViews, false, ViewGuid);                            
+                            mj.ExportItemAndAttachments(mi, collectResult.Vr9RTZ(), 1, persistedViews, false, ViewGuid);                            
                         }
                         else
                         {
@@ -381,10 +381,10 @@ namespace Pelvera.SPListX.Exporting
                         }                        
                     }                                                                                 
                     
-                    // Writes a progress entry every 100 on mj.VQ4KzZ; a count of 0 also matches.
-                    if (mj.VQ4KzZ % 100 == 0)
+                    // Writes a progress entry every 100 on mj.handledItemCount; a count of 0 also matches.
+                    if (mj.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.VQ4KzZ.ToString());
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
 
                 foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
 
                 mv.p2oXJZ(fieldRefBuilder.ToString());
@@ -907,7 +907,7 @@ namespace Pelvera.SPListX.Exporting
 
                 foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
-                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
 
                 ni.p2oXJZ(fieldRefBuilder.ToString());
@@ -1178,10 +1178,10 @@ namespace Pelvera.SPListX.Exporting
                         }                        
                     }                    
                     
-                    // Writes a progress entry every 100 on ne.VQ4KzZ, including at 0.
-                    if (ne.VQ4KzZ % 100 == 0)
+                    // Writes a progress entry every 100 on ne.handledItemCount, including at 0.
+                    if (ne.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.VQ4KzZ.ToString());
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)

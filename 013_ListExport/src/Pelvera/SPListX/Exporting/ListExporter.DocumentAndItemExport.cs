@@ -89,7 +89,7 @@ namespace Pelvera.SPListX.Exporting
                             // here, and the outer catch logs it as a failure with code -7.
                             file = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;   
 
-                            VQ4KzZ++;  
+                            handledItemCount++;  
                             lq++;  
                               
                             kr = bg.ayk();
@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
                                                             if (permissionTask != null)
                                                                 jh = permissionTask.Result;
 
-                                                            jf += pl(version.zer9I().xmaZdZ(), version.zer9I().GetListItemProperties(),
+                                                            jf += pl(version.zer9I().GetList(), version.zer9I().GetListItemProperties(),
                                                                     version.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(),
                                                                     versionPath, jobId, false, null);
                                                         }
@@ -473,7 +473,7 @@ namespace Pelvera.SPListX.Exporting
                                                     if (permissionTask != null)
                                                         jh = permissionTask.Result;
 
-                                                jf+= pl(file.xmaZdZ(), file.GetListItemProperties(),
+                                                jf+= pl(file.GetList(), file.GetListItemProperties(),
                                                             file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
 
                                                       if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
@@ -637,7 +637,7 @@ namespace Pelvera.SPListX.Exporting
             /// then metadata for the current item. isNested suppresses the final result row for
             /// items logged through a parent.
             /// </summary>
-            private void jZmJJZ(string folderPath, string fileName, double progressStep, object remoteObject, bool isNested, System.Guid jobId)
+            private void ExportItemAndAttachments(string folderPath, string fileName, double progressStep, object remoteObject, bool isNested, System.Guid jobId)
             {
                 // Logging is on by default. Paths that write their own rows turn it off.
                 jg = true;
@@ -653,7 +653,7 @@ namespace Pelvera.SPListX.Exporting
                 try
                 {
 
-                    VQ4KzZ++;  
+                    handledItemCount++;  
                     lq++;  
 
 
@@ -717,12 +717,12 @@ namespace Pelvera.SPListX.Exporting
 
                         // Version metadata is only written when the server version code is 1 or
                         // above.
-                        if (hw.Metadata.CreateMetadataFile && (int)item.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
+                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
                         {
                             
                             // Versions are skipped for LatestVersion and for list template code
                             // 112, whose history is not walked.
-                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 112)
+                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.GetList().__nc70b9b68fafe49b265fd7b7b() != 112)
                             {
                             
                                 using (__n9571a7e38acef1757c493517.pFFjOZ versions = item.SLiTX())
@@ -778,7 +778,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (permissionTask != null)
                                                     jh = permissionTask.Result;
 
-                                                jf += pl(version.__ne4c57ab5376b93f4b1464415().xmaZdZ(), version.__n90d944290d5a871ef9c998ce(),
+                                                jf += pl(version.__ne4c57ab5376b93f4b1464415().GetList(), version.__n90d944290d5a871ef9c998ce(),
                                                         version.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(),
                                                         "", jobId, false, null);
                                             }
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // When no version history is walked, only SP2013 sources write a
                                 // row here.
-                                if ( item.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
+                                if ( item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
                                 {
                                    rb();
                                  pq(E1WXf, ku, 1, 1, 0, 0);   
@@ -894,7 +894,7 @@ namespace Pelvera.SPListX.Exporting
                                         jh = permissionTask.Result;
 
 
-                                    jf += pl(item.xmaZdZ(), item.GetListItemProperties(),
+                                    jf += pl(item.GetList(), item.GetListItemProperties(),
                                             item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
 
                                     if (MetadataFileWriter != null)
@@ -1070,7 +1070,7 @@ namespace Pelvera.SPListX.Exporting
                         modifiedDate = item.__nd0fc033fe0615cbd05cb88c8();
 
                         // The OOkLy flag is cleared for list template code 108.
-                        if ((int)item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                        if ((int)item.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                         {
                             OOkLy = 0;
 
@@ -1135,7 +1135,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 if (isWritten)
                                 {
-                                    if ((int)currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
+                                    if ((int)currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
                                     {
                                         lc = jc.ToString();
 

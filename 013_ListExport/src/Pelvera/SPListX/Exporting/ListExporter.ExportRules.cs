@@ -50,7 +50,7 @@ namespace Pelvera.SPListX.Exporting
                             // clImz. Both are passed by ref, so their state carries over to the
                             // next iteration.
                             b.x.rd(rulesEntry, ref currentRule, ref currentGroup, ref clImz,
-                                                 iRmysZ);
+                                                 listColumns);
                         }
                         else
                         {
@@ -74,7 +74,7 @@ namespace Pelvera.SPListX.Exporting
                             currentGroup = null;
 
                             b.x.rd(rulesEntry, ref currentRule, ref currentGroup, ref clImz,
-                                     iRmysZ);
+                                     listColumns);
                         }
                     }
                     // The last group is never closed inside the loop, so any pending group is
@@ -138,7 +138,7 @@ namespace Pelvera.SPListX.Exporting
                     // he is reset here as well, so a run without groups does not keep groups from
                     // an earlier run.
                     he = new List<b.o>();
-                    b.x.rk(rules, ref clImz, iRmysZ);
+                    b.x.rk(rules, ref clImz, listColumns);
                 }
             }
             catch (Exception ex)
@@ -1010,37 +1010,37 @@ namespace Pelvera.SPListX.Exporting
                             // DataColumnCollection.Add from throwing when two selections resolve
                             // to the same field or a fixed column has the same name.
                             if (string.Equals(fieldEntry.DisplayName,
-                                field.ytPx1Z(),
+                                field.GetDisplayName(),
                                               StringComparison.
                                                   InvariantCultureIgnoreCase)
-                                && field.d6vDpZ() != b.ar.Ѓ() &&
-                                !XDP31.Columns.Contains(field.d6vDpZ()))
+                                && field.GetInternalName() != b.ar.Ѓ() &&
+                                !XDP31.Columns.Contains(field.GetInternalName()))
                             {
                                 // Fields of type Έ get DateTime columns, types Ή and Є get double
                                 // columns, and every other type is stored as string.
                                 if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Έ())
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(DateTime)))
                                         ;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Ή())
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(double)));
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Є())
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(double)));
                                 }
                                 else
                                 {
                                     XDP31.Columns.Add(new DataColumn(field.
-                                                                 d6vDpZ(),
+                                                                 GetInternalName(),
                                                              typeof(string)));
                                 }
 

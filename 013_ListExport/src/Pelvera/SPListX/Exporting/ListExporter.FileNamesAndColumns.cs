@@ -26,7 +26,7 @@ namespace Pelvera.SPListX.Exporting
 				if (!string.IsNullOrEmpty(hc.FileOptions.VersionFileName))
 				{
 					configOutFname = hc.FileOptions.VersionFileName;
-					configOutFname = configOutFname.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
+					configOutFname = configOutFname.Replace(be.akb(), item.GetList().BYp5WZ());
 					// The date placeholder uses the current clock time, so two calls around a tick
 					// boundary can give different names for the same item.
 					configOutFname = configOutFname.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
@@ -94,7 +94,7 @@ namespace Pelvera.SPListX.Exporting
 				if (!string.IsNullOrEmpty(hc.FileOptions.AlternateFileName))
 				{
 					strValue = hc.FileOptions.AlternateFileName;
-					strValue = strValue.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
+					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahl(), item.__n0fc594b1c5bd7c30c6eac959().ToString(be.ahd()));
@@ -174,8 +174,8 @@ namespace Pelvera.SPListX.Exporting
 					item.Y1Nn6Z())
 				{
 					strValue = hc.FileOptions.AttachmentFolderName;
-					strValue = strValue.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
-					strValue = strValue.Replace(be.arm(), item.xmaZdZ().KsvQaZ().BYp5WZ());
+					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
+					strValue = strValue.Replace(be.arm(), item.GetList().GetWeb().BYp5WZ());
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 					strValue = strValue.Replace(be.bbb(), item.__n75d6f53eed260574c386292f().ToString());
@@ -256,7 +256,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = hc.FileOptions.VersionFolderName;
 				}
 
-				strValue = strValue.Replace(be.akb(), item.xmaZdZ().BYp5WZ());
+				strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
 				strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
 				strValue = strValue.Replace(be.aho(), versionIdentifier);
 			}
@@ -729,32 +729,32 @@ namespace Pelvera.SPListX.Exporting
 					MetadataFileWriter.AlternateHeaders = hc.AlternateHeaders;
 
 					// Create the base data columns.
-					hh = MetadataFileWriter.SA5KrZ(be.ahf(), be.adm(), true);
+					hh = MetadataFileWriter.AddColumn(be.ahf(), be.adm(), true);
 					// The third argument is true only for the base columns. The later optional
 					// columns pass false.
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() == 1)
 					{
-						hj = MetadataFileWriter.SA5KrZ(be.Ђ(), be.adm(), true);
+						hj = MetadataFileWriter.AddColumn(be.Ђ(), be.adm(), true);
 					}
 					if (item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						h0iKuZ = MetadataFileWriter.SA5KrZ(be.azy(), be.adm(), false);
-						hm = MetadataFileWriter.SA5KrZ(be.aab(), be.adm(), false);
+						h0iKuZ = MetadataFileWriter.AddColumn(be.azy(), be.adm(), false);
+						hm = MetadataFileWriter.AddColumn(be.aab(), be.adm(), false);
 					}
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						hl = MetadataFileWriter.SA5KrZ(be.azz(), be.adm(), false);
+						hl = MetadataFileWriter.AddColumn(be.azz(), be.adm(), false);
 					}
-					hk = MetadataFileWriter.SA5KrZ(be.baa(), be.adm(), false);
+					hk = MetadataFileWriter.AddColumn(be.baa(), be.adm(), false);
 
 					// Create the permission columns.
 					if (hc.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
 					{
-						hi = MetadataFileWriter.SA5KrZ(be.ayx(), be.adm(), false);
+						hi = MetadataFileWriter.AddColumn(be.ayx(), be.adm(), false);
 
 						if (hc.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = MetadataFileWriter.SA5KrZ(be.ayy(), be.adm(), false);
+							E9JvAZ = MetadataFileWriter.AddColumn(be.ayy(), be.adm(), false);
 						}
 					}
 
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
 				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);
-					dispName = enmDCol.d6vDpZ();
+					dispName = enmDCol.GetInternalName();
 					dataColumn = (aa)he[dispName];
 					value = null;
 

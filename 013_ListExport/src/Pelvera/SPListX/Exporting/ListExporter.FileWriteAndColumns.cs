@@ -428,28 +428,28 @@ namespace Pelvera.SPListX.Exporting
                 try
                 {
                     MetadataFileWriter.AlternateHeaders = fz.AlternateHeaders;
-                    ge = MetadataFileWriter.SA5KrZ(b.ar.acl(), b.ar.vn(), true);
+                    ge = MetadataFileWriter.AddColumn(b.ar.acl(), b.ar.vn(), true);
                     if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() == 1))
                     {
-                        gg = MetadataFileWriter.SA5KrZ(b.ar.acm(), b.ar.vn(), true);
+                        gg = MetadataFileWriter.AddColumn(b.ar.acm(), b.ar.vn(), true);
                     }
                     if (listInfo.__n44743630dc4ac83e8f128480() != 1)
                     {
-                        h0iKuZ = MetadataFileWriter.SA5KrZ(b.ar.acn(), b.ar.vn(), false);
-                        gj = MetadataFileWriter.SA5KrZ(b.ar.Е(), b.ar.vn(), false);
+                        h0iKuZ = MetadataFileWriter.AddColumn(b.ar.acn(), b.ar.vn(), false);
+                        gj = MetadataFileWriter.AddColumn(b.ar.Е(), b.ar.vn(), false);
                     }
                     if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() != 1))
                     {
-                        gi = MetadataFileWriter.SA5KrZ(b.ar.aco(), b.ar.vn(), false);
+                        gi = MetadataFileWriter.AddColumn(b.ar.aco(), b.ar.vn(), false);
                     }
-                    gh = MetadataFileWriter.SA5KrZ(b.ar.acp(), b.ar.vn(), false);
+                    gh = MetadataFileWriter.AddColumn(b.ar.acp(), b.ar.vn(), false);
 
                     if ((fz.PermissionOptions.ExportPermission) && (ppyWz.__n3bb7b983834f2523ff7a01f9()))
                     {
-                        gf = MetadataFileWriter.SA5KrZ(b.ar.acq(), b.ar.vn(), false);
+                        gf = MetadataFileWriter.AddColumn(b.ar.acq(), b.ar.vn(), false);
                         if (fz.PermissionOptions.CreateInheritedColumn)
                         {
-                            E9JvAZ = MetadataFileWriter.SA5KrZ(b.ar.acr(), b.ar.vn(), false);
+                            E9JvAZ = MetadataFileWriter.AddColumn(b.ar.acr(), b.ar.vn(), false);
                         }
                     }
 
@@ -602,7 +602,7 @@ namespace Pelvera.SPListX.Exporting
                 foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
                 {
                     field = new ac();
-                    fieldKey = column.d6vDpZ();
+                    fieldKey = column.GetInternalName();
                     // Every column key in ColumnSet.azk must already have an entry in gb. The entry
                     // is updated and stored back at the same key.
                     field = (ac)gb[fieldKey];
@@ -812,9 +812,9 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     dr = column.BYp5WZ();
 
-                                    if (gb.ContainsKey(column.d6vDpZ()))
+                                    if (gb.ContainsKey(column.GetInternalName()))
                                     {
-                                        field = (ac)gb[column.d6vDpZ()];
+                                        field = (ac)gb[column.GetInternalName()];
                                         if (field.te != null)
                                         {
                                             // Size fields are scaled through jq. If the text does

@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting {
                     // parentFolders ends up ordered from the nearest parent outwards, and the root
                     // is left out.
                     while (parentFolder != null) {
-                        if (string.Equals(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), parentFolder.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), parentFolder.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(currentFolder);
@@ -130,7 +130,7 @@ namespace Pelvera.SPListX.Exporting {
                             folderCreated = false;
                             contentTypeName = string.Empty;
                             if (entry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                contentTypeName = entry.Value.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                                contentTypeName = entry.Value.__n1fd7df15d30aa2581820c364().Id;
                             }
                             // Folders whose content type name starts with the bg.apd() prefix get
                             // the extra document-set handling: an optional package folder and a
@@ -163,7 +163,7 @@ namespace Pelvera.SPListX.Exporting {
                     pendingParent = listItem.__nd8854e557838932bfe799d76();
                     pendingFolder = pendingParent;
                     while (pendingParent != null) {
-                        if (string.Equals(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), pendingParent.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                        if (string.Equals(listItem.GetList().__na125081a0ea7a5c88b26f709(), pendingParent.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
                             break;
                         }
                         parentFolders.Add(pendingFolder);
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting {
                             pendingCreated = false;
                             pendingContentType = string.Empty;
                             if (pendingEntry.Value.__n1fd7df15d30aa2581820c364() != null) {
-                                pendingContentType = pendingEntry.Value.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                                pendingContentType = pendingEntry.Value.__n1fd7df15d30aa2581820c364().Id;
                             }
                             if (pendingContentType.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase) && hw.Metadata.CreateMetadataFile) {
                                 ob(pendingEntry.Value, listId, pendingEntry.Key);
@@ -450,7 +450,7 @@ namespace Pelvera.SPListX.Exporting {
             System.Func<string> permissionReader = null;
             ListExporter.be closure = new ListExporter.be();
             closure.IKGNs = folder;
-            closure.qZeRRZ = this;
+            closure.parentExporter = this;
             exportAsItem = false;
             permissionTask = null;
             try {
@@ -472,7 +472,7 @@ namespace Pelvera.SPListX.Exporting {
                         // For lists of type 0, every folder is exported as an item. For type 1,
                         // exportAsItem stays false in both outcomes of the inner check.
                         if (currentList.__n44743630dc4ac83e8f128480() == 1) {
-                            if (contentType != null && !contentType.xRXJGZ.Equals(bg.apr(), System.StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511()) {
+                            if (contentType != null && !contentType.Id.Equals(bg.apr(), System.StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511()) {
                                 exportAsItem = false;
                             }
                         } else if (currentList.__n44743630dc4ac83e8f128480() == 0) {
@@ -481,7 +481,7 @@ namespace Pelvera.SPListX.Exporting {
                         if (umLokZ) {
                             if (exportAsItem) {
                                 itemName = pj(closure.IKGNs.__n0e1977c003de40bf4804af25());
-                                jZmJJZ(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
+                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
                                 CZZm0Z(folderUrl);
                                 E1WXf = string.Concat(folderUrl, bg.җ());
                                 OOkLy = 1;
@@ -494,7 +494,7 @@ namespace Pelvera.SPListX.Exporting {
                                     jh = permissionTask.Result;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
-                                    pl(closure.IKGNs.xmaZdZ(), closure.IKGNs.GetListItemProperties(), closure.IKGNs.__n90d944290d5a871ef9c998ce(), closure.IKGNs.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
+                                    pl(closure.IKGNs.GetList(), closure.IKGNs.GetListItemProperties(), closure.IKGNs.__n90d944290d5a871ef9c998ce(), closure.IKGNs.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
                                 }
                                 po(closure.IKGNs.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
                             }
@@ -548,13 +548,13 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 // SharePoint 2007 sites ignore the filter unless the list template is 101, so the
                 // request is sent unfiltered.
-                if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
                     clImz = string.Empty;
                     hi = false;
                 }
                 try {
                     try {
-                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apl(), ex.Message);
@@ -590,18 +590,18 @@ namespace Pelvera.SPListX.Exporting {
                     } else {
                         clImz = bg.abj();
                     }
-                    if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                    if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
                         clImz = string.Empty;
                         hi = false;
                     }
                     try {
                         try {
-                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                             hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         }
                     } finally {
                         rootItemRequest = null;
@@ -640,18 +640,18 @@ namespace Pelvera.SPListX.Exporting {
                 } else {
                     clImz = bg.aed();
                 }
-                if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
                     clImz = string.Empty;
                     hh = false;
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     } catch (System.Exception ex) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     }
                 } finally {
                     folderRequest = null;

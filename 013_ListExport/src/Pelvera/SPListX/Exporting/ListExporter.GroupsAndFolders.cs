@@ -312,7 +312,7 @@ namespace Pelvera.SPListX.Exporting
                                 listSettings = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(folder.__na9ab47c819acd40444456dc7());
                                 if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
-                                    if (listSettings != null && !listSettings.xRXJGZ.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())
+                                    if (listSettings != null && !listSettings.Id.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())
                                         exportListDirectly = false;
                                 }
                                 else if (currentList.__n44743630dc4ac83e8f128480() == 0)
@@ -322,7 +322,7 @@ namespace Pelvera.SPListX.Exporting
                                     if (exportListDirectly)
                                     {
                                         listFileName = kg(folder.__n0e1977c003de40bf4804af25());
-                                        jZmJJZ(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
+                                        ExportItemAndAttachments(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
                                         CZZm0Z(folderTitle);
                                         E1WXf = folderTitle + b.ar.vp();
                                         OOkLy = 1;
@@ -338,14 +338,14 @@ namespace Pelvera.SPListX.Exporting
                                         if (fz.Metadata.CreateMetadataFile)
                                         {
                                             if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
-                                                kh(folder.xmaZdZ(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
+                                                kh(folder.GetList(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
                                         }
                                         kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
                                     }
                                 }
                             }
 
-                            if (umLokZ && folder.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (umLokZ && folder.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                             {
                                 if (createSubFolder && fz.FileOptions.ExportPhysicalFile)
                                 {
@@ -561,7 +561,7 @@ namespace Pelvera.SPListX.Exporting
                                     ec = b.ar.we();
                                     xmw2z = jr(b.ar.wf(), ib);
                                     bWxRE = -4;
-                                    eo = b.ar.wg() + folder.xmaZdZ().__na125081a0ea7a5c88b26f709() + b.ar.wh();
+                                    eo = b.ar.wg() + folder.GetList().__na125081a0ea7a5c88b26f709() + b.ar.wh();
                                     fb = 0;
                                 }
                                 if (string.IsNullOrEmpty(ec))
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    itemRequest = new ListExporter.j(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
+                                    itemRequest = new ListExporter.j(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
@@ -646,16 +646,16 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    alternateItemRequest = new ListExporter.n(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
+                                    alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                             }
                             finally
@@ -691,16 +691,16 @@ namespace Pelvera.SPListX.Exporting
                         {
                             try
                             {
-                                folderRequest = new ListExporter.k(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
+                                folderRequest = new ListExporter.k(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
                                 fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                         }
                         finally
@@ -716,7 +716,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             finally
@@ -733,7 +733,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             return true;

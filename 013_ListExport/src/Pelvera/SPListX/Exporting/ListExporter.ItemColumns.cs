@@ -30,41 +30,41 @@ namespace Pelvera.SPListX.Exporting
 					// Column handles must be created before B9bLt registers the field columns, so
 					// they come first in the output. The third argument differs per column and is
 					// left as each call passes it.
-					ic = MetadataFileWriter.SA5KrZ(bg.afa(), bg.з(), true);
+					ic = MetadataFileWriter.AddColumn(bg.afa(), bg.з(), true);
 					// The physical file path column exists only for libraries (context level 1),
 					// while ih is created only for lists. WriteItem writes to ih without that
 					// check.
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() == 1)
 					{
-						ie = MetadataFileWriter.SA5KrZ(bg.afe(), bg.з(), true);
+						ie = MetadataFileWriter.AddColumn(bg.afe(), bg.з(), true);
 					}
-					h0iKuZ = MetadataFileWriter.SA5KrZ(bg.brg(), bg.з(), false);
-					ii = MetadataFileWriter.SA5KrZ(bg.awl(), bg.з(), false);
+					h0iKuZ = MetadataFileWriter.AddColumn(bg.brg(), bg.з(), false);
+					ii = MetadataFileWriter.AddColumn(bg.awl(), bg.з(), false);
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() != 1)
 					{
 						if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableAttachmentPackaging)
 						{
-							ih = MetadataFileWriter.SA5KrZ(bg.awm(), bg.з(), true);
+							ih = MetadataFileWriter.AddColumn(bg.awm(), bg.з(), true);
 						}
 						else
 						{
-							ih = MetadataFileWriter.SA5KrZ(bg.awm(), bg.з(), false);
+							ih = MetadataFileWriter.AddColumn(bg.awm(), bg.з(), false);
 						}
 					}
-					ig = MetadataFileWriter.SA5KrZ(bg.awn(), bg.з(), false);
+					ig = MetadataFileWriter.AddColumn(bg.awn(), bg.з(), false);
 					if (hw.Metadata.MetadataType == MetadataOptions.MetadataTypeOptions.Item && hw.Metadata.ExportMetadataColumns == MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined)
 					{
-						ij = MetadataFileWriter.SA5KrZ(bg.aax(), bg.alj(), false);
-						ik = MetadataFileWriter.SA5KrZ(bg.Й(), bg.alj(), false);
-						il = MetadataFileWriter.SA5KrZ(bg.avc(), bg.aoe(), false);
-						im = MetadataFileWriter.SA5KrZ(bg.avb(), bg.aoe(), false);
+						ij = MetadataFileWriter.AddColumn(bg.aax(), bg.alj(), false);
+						ik = MetadataFileWriter.AddColumn(bg.Й(), bg.alj(), false);
+						il = MetadataFileWriter.AddColumn(bg.avc(), bg.aoe(), false);
+						im = MetadataFileWriter.AddColumn(bg.avb(), bg.aoe(), false);
 					}
 					if (hw.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
 					{
-						id = MetadataFileWriter.SA5KrZ(bg.auv(), bg.з(), false);
+						id = MetadataFileWriter.AddColumn(bg.auv(), bg.з(), false);
 						if (hw.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = MetadataFileWriter.SA5KrZ(bg.auw(), bg.з(), false);
+							E9JvAZ = MetadataFileWriter.AddColumn(bg.auw(), bg.з(), false);
 						}
 					}
 					MetadataFileWriter.B9bLt(ColumnSet.bqy.GetEnumerator());
@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
 						if (secondUser.Contains(bg.awd()))
 						{
 							string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(secondUser);
-							secondUser = currentList.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+							secondUser = currentList.GetWeb().ZGeodZ(loginName, UserNameQueryType.FullName);
 						}
 					}
 					if (values.ContainsKey(bg.М()))
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
 						if (firstUser.Contains(bg.awd()))
 						{
 							string loginName2 = __n39ffb7a14bf91d51421f087a.C5vhlZ(firstUser);
-							firstUser = currentList.KsvQaZ().ZGeodZ(loginName2, UserNameQueryType.FullName);
+							firstUser = currentList.GetWeb().ZGeodZ(loginName2, UserNameQueryType.FullName);
 						}
 					}
 				}
@@ -295,7 +295,7 @@ namespace Pelvera.SPListX.Exporting
 					// The column struct is copied out of hy, changed, and stored back under the
 					// same key. Without the write-back, changes to wu would be lost.
 					column = default(ak);
-					text = item.d6vDpZ();
+					text = item.GetInternalName();
 					column = (ak)hy[text];
 					obj = null;
 					if (useFieldValues)
@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
 								// value parses in the site culture. The sign of b3xyB() picks the
 								// direction. A negative value moves the date forward a day, a
 								// positive one moves it back, and zero leaves it unchanged.
-								if (context.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
+								if (context.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
 								{
 									try
 									{
@@ -409,7 +409,7 @@ namespace Pelvera.SPListX.Exporting
 									if (obj.ToString().Contains(bg.awd()))
 									{
 										string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(obj.ToString());
-										column.wu = currentList.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+										column.wu = currentList.GetWeb().ZGeodZ(loginName, UserNameQueryType.FullName);
 									}
 								}
 								catch (Exception ex3)
@@ -585,7 +585,7 @@ namespace Pelvera.SPListX.Exporting
 						try
 						{
 							string text3 = string.Empty;
-							__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.avu(), bg.avv(), field.ytPx1Z());
+							__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
 							text3 = field.rQfWqZ(listItem as __n5b65c8d2f999be42dfda165b);
 							// For list rows (IsList), rich text is HTML-decoded before writing.
 							// Document rows keep the text as stored.
@@ -723,9 +723,9 @@ namespace Pelvera.SPListX.Exporting
 								try
 								{
 									km = field.BYp5WZ();
-									if (hy.ContainsKey(field.d6vDpZ()))
+									if (hy.ContainsKey(field.GetInternalName()))
 									{
-										column = (ak)hy[field.d6vDpZ()];
+										column = (ak)hy[field.GetInternalName()];
 										if (column.wu != null)
 										{
 											// Each field writes exactly one cell, empty when it

@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
             SYKVk = 0;
             lp = 0;
             lw = 0;
-            VQ4KzZ = 0;
+            handledItemCount = 0;
             lu = 0;
             lv = 0;
             lx = 0;
@@ -280,10 +280,10 @@ namespace Pelvera.SPListX.Exporting
                 // Wu0LBZ is reused.
                 if (mk == true)
                 {
-                    // NEChGZ * mi gives the completed-block base and j1TU1Z / mj adds the current
+                    // percentPerStep * mi gives the completed-block base and currentStepPercent / mj adds the current
                     // fraction. For example, 2 * 50 + 10 / 40 = 100.25, and the cast below
                     // truncates it to 100.
-                    Wu0LBZ = NEChGZ * mi + (double)j1TU1Z / (double)mj;
+                    Wu0LBZ = percentPerStep * mi + (double)currentStepPercent / (double)mj;
                 }
 
                 // The path shown in progress is chosen by priority: the physical export path, then
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
                 // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (ZLQ3L == bg.aex())
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {
@@ -310,7 +310,7 @@ namespace Pelvera.SPListX.Exporting
         #region Model Properties
         public DataSet bqq
         {
-            get { return KBiSCZ; }
+            get { return logDataSet; }
         }
 
         #endregion Model Properties
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
         {
             // This builds one parent table, Q1G7D, keyed by the list identifier, with four child
             // tables linked to it through nested relations.
-            KBiSCZ = new DataSet(bg.ajb());
+            logDataSet = new DataSet(bg.ajb());
             Q1G7D = new DataTable(bg.ψ());
             Q1G7D.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             Q1G7D.Columns.Add(new DataColumn(bg.ajc(), typeof(bool), "", MappingType.Attribute));
@@ -342,12 +342,12 @@ namespace Pelvera.SPListX.Exporting
             kj.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             kj.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
 
-            uGStPZ = new DataTable(bg.ajn());
-            uGStPZ.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
-            uGStPZ.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
-            uGStPZ.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
-            uGStPZ.Columns.Add(new DataColumn(bg.ajo(), typeof(bool), "", MappingType.Attribute));
-            uGStPZ.Columns.Add(new DataColumn(bg.ajp(), typeof(bool), "", MappingType.Attribute));
+            logColumnTable = new DataTable(bg.ajn());
+            logColumnTable.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
+            logColumnTable.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            logColumnTable.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
+            logColumnTable.Columns.Add(new DataColumn(bg.ajo(), typeof(bool), "", MappingType.Attribute));
+            logColumnTable.Columns.Add(new DataColumn(bg.ajp(), typeof(bool), "", MappingType.Attribute));
 
             lOsF0Z = new DataTable(bg.г());
             lOsF0Z.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
@@ -360,18 +360,18 @@ namespace Pelvera.SPListX.Exporting
             kk.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
-            KBiSCZ.Tables.Add(Q1G7D);
-            KBiSCZ.Tables.Add(uGStPZ);
-            KBiSCZ.Tables.Add(lOsF0Z);
-            KBiSCZ.Tables.Add(kj);
-            KBiSCZ.Tables.Add(kk);
+            logDataSet.Tables.Add(Q1G7D);
+            logDataSet.Tables.Add(logColumnTable);
+            logDataSet.Tables.Add(lOsF0Z);
+            logDataSet.Tables.Add(kj);
+            logDataSet.Tables.Add(kk);
             // The primary key is what lets AddListColumnInformation find an existing list row with
             // Rows.Find.
             Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[bg.aan()] };
             // Passing true creates a foreign-key constraint, so a child row whose link value has
             // no parent row in Q1G7D is rejected. Nested makes the child rows appear inside their
             // parent element in the XML.
-            DataRelation relation = new DataRelation(bg.ajs(), Q1G7D.Columns[bg.aan()], uGStPZ.Columns[bg.ajl()], true);
+            DataRelation relation = new DataRelation(bg.ajs(), Q1G7D.Columns[bg.aan()], logColumnTable.Columns[bg.ajl()], true);
             relation.Nested = true;
 
             DataRelation relation1 = new DataRelation(bg.ajt(), Q1G7D.Columns[bg.aan()], lOsF0Z.Columns[bg.ajl()], true);
@@ -383,10 +383,10 @@ namespace Pelvera.SPListX.Exporting
             DataRelation relation3 = new DataRelation(bg.ajv(), Q1G7D.Columns[bg.aan()], kk.Columns[bg.ajl()], true);
             relation3.Nested = true;
 
-            KBiSCZ.Relations.Add(relation);
-            KBiSCZ.Relations.Add(relation1);
-            KBiSCZ.Relations.Add(relation2);
-            KBiSCZ.Relations.Add(relation3);
+            logDataSet.Relations.Add(relation);
+            logDataSet.Relations.Add(relation1);
+            logDataSet.Relations.Add(relation2);
+            logDataSet.Relations.Add(relation3);
         }
 
         /// <summary>
@@ -417,9 +417,9 @@ namespace Pelvera.SPListX.Exporting
                                 // A selected column with no format is still recorded, under its
                                 // own name with a fixed type text and a false flag.
                                 if (format == null)
-                                    uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
+                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
                                 else
-                                    uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.__nb0abfb095c5eae6afe17cf63(), true);
+                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.__nb0abfb095c5eae6afe17cf63(), true);
                             }
 
                         }
@@ -429,7 +429,7 @@ namespace Pelvera.SPListX.Exporting
                             // columns are exported.
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in ColumnSet.bqy)
                             {
-                                uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
+                                logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
                             }
                         }
 
@@ -438,7 +438,7 @@ namespace Pelvera.SPListX.Exporting
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
                     {
-                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.ytPx1Z(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
+                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
                     }
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
 
@@ -451,7 +451,7 @@ namespace Pelvera.SPListX.Exporting
                             // Only condition fields with no matching column in currentList go to kk.
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(data.ytPx1Z(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(data.GetDisplayName(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     found = true;
                                 }
@@ -465,7 +465,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     // AcceptChanges marks all rows as unchanged after each list is added.
                     Q1G7D.AcceptChanges();
-                    uGStPZ.AcceptChanges();
+                    logColumnTable.AcceptChanges();
                     lOsF0Z.AcceptChanges();
                     kj.AcceptChanges();
                     kk.AcceptChanges();
@@ -496,7 +496,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The file is written as UTF-16 (Encoding.Unicode) in the folder gd.
                 writer = new XmlTextWriter(gd + bg.ait(), Encoding.Unicode);
-                KBiSCZ.WriteXml(writer);
+                logDataSet.WriteXml(writer);
             }
             catch (Exception ex)
             {
@@ -613,14 +613,14 @@ namespace Pelvera.SPListX.Exporting
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
                     ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky);
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
                     ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky};
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky};
                 }
                 S7Jev.AcceptChanges();
                 ke.AcceptChanges();
@@ -792,7 +792,7 @@ namespace Pelvera.SPListX.Exporting
         private static bool IsMatchingScope(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
             // This comparison uses the current culture and is case-sensitive.
-            return scopes.ytPx1Z().Equals(bg.ahg(), StringComparison.CurrentCulture);
+            return scopes.GetDisplayName().Equals(bg.ahg(), StringComparison.CurrentCulture);
         }
 
         private static string GetScopeValue(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
@@ -802,7 +802,7 @@ namespace Pelvera.SPListX.Exporting
 
         private static bool IsMatchingScopeForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
-            return scopes.ytPx1Z().Equals(bg.ahg(), StringComparison.CurrentCulture);
+            return scopes.GetDisplayName().Equals(bg.ahg(), StringComparison.CurrentCulture);
         }
 
         private static string GetScopeValueForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)

@@ -79,11 +79,11 @@ namespace Pelvera.SPListX.Exporting
 						if (st.MetadataFileWriter != null)
 						{
 							List<string> lstMetadataHeaders = new List<string>() { bg.afa(), bg.afb(), bg.afc() };
-							st.ESVwgZ = st.MetadataFileWriter.SA5KrZ(bg.afa(), bg.afd(), true);
+							st.ESVwgZ = st.MetadataFileWriter.AddColumn(bg.afa(), bg.afd(), true);
 							if (st.hw.FileOptions.ExportPhysicalFile)
 							{
 								lstMetadataHeaders.Insert(1, bg.afe());
-								st.KnaehZ = st.MetadataFileWriter.SA5KrZ(bg.afe(), bg.afd(), true);
+								st.KnaehZ = st.MetadataFileWriter.AddColumn(bg.afe(), bg.afd(), true);
 							}
 							st.MetadataFileWriter.FBTW2Z = lstMetadataHeaders;
 							st.MetadataFileWriter.B9bLt(null);

@@ -198,7 +198,7 @@ namespace Pelvera.SPListX.Exporting
                 // either of them.
                 tx = runnerCore;
                 currentList = sourceList;
-                ppyWz = currentList.KsvQaZ();
+                ppyWz = currentList.GetWeb();
                 tw = destinationUrl;
                 _listGuid = sourceList.__n75d6f53eed260574c386292f();
 
@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
                         // From 2 up, it is built from several result values, including an integer
                         // that is parsed with the invariant culture.
                         if (
-                            (int)currentList.KsvQaZ()
+                            (int)currentList.GetWeb()
                                   .__nb51a80b70327edd44be69cbd()
                                   .__n1c94c7bc37d47bde89cffede()
                             < 2
@@ -455,7 +455,7 @@ namespace Pelvera.SPListX.Exporting
                             // The literal 1 and false are passed as they stand. The view id ties
                             // the saved item to the view that was used, and it is Guid.Empty when
                             // there is none.
-                            tx.jZmJJZ(
+                            tx.ExportItemAndAttachments(
                                 tw,
                                 itemResult.Vr9RTZ(),
                                 1,
@@ -511,7 +511,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Progress is logged whenever the runner's counter is a multiple of 100, for
                     // example at 100, 200 and 300. It is also logged at 0.
-                    if (tx.VQ4KzZ % 100 == 0)
+                    if (tx.handledItemCount % 100 == 0)
                     {
                         __n0f2a9dcd9667be9004505617
                                      .eWkNW()
@@ -519,7 +519,7 @@ namespace Pelvera.SPListX.Exporting
                                          bg.abe(),
                                          bg.abb(),
                                          bg.abf()
-                                         + tx.VQ4KzZ.ToString()
+                                         + tx.handledItemCount.ToString()
                                      );
                     }
                 }
@@ -878,7 +878,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The list stored on the runner reached through zr is the one that is passed, not
                 // a local copy.
-                zr.qZeRRZ.nbI6w(zr.qZeRRZ.currentList, y55asZ);
+                zr.parentExporter.nbI6w(zr.parentExporter.currentList, metadataFileName);
             }
         }
 
@@ -886,7 +886,7 @@ namespace Pelvera.SPListX.Exporting
         {
             public void zt()
             {
-                qZeRRZ.nbI6w(qZeRRZ.currentList, y55asZ);
+                parentExporter.nbI6w(parentExporter.currentList, metadataFileName);
             }
         }
 
@@ -896,9 +896,9 @@ namespace Pelvera.SPListX.Exporting
             {
                 // jh is cleared before every qb call, so text from an earlier call does not carry
                 // over.
-                qZeRRZ.jh = string.Empty;
+                parentExporter.jh = string.Empty;
 
-                return qZeRRZ.qb(qZeRRZ.currentList, zu.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.currentList, zu.__n75d6f53eed260574c386292f().ToString());
             }
         }
 
@@ -906,9 +906,9 @@ namespace Pelvera.SPListX.Exporting
         {
             public string PvBhxZ()
             {
-                qZeRRZ.jh = string.Empty;
+                parentExporter.jh = string.Empty;
 
-                return qZeRRZ.qb(qZeRRZ.currentList, zw.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.currentList, zw.__n75d6f53eed260574c386292f().ToString());
             }
         }
 
@@ -941,12 +941,12 @@ namespace Pelvera.SPListX.Exporting
         {
             public string KZhQ4Z()
             {
-                qZeRRZ.jh = string.Empty;
+                parentExporter.jh = string.Empty;
 
                 // The value comes from the row's column named by bg.aac(). ToString throws if that
                 // entry is null.
-                return qZeRRZ.qb(
-                    qZeRRZ.currentList,
+                return parentExporter.qb(
+                    parentExporter.currentList,
                     IKGNs.__n90d944290d5a871ef9c998ce()[bg.aac()].ToString()
                 );
             }
@@ -957,7 +957,7 @@ namespace Pelvera.SPListX.Exporting
             public bool ZkyctZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 c)
             {
                 // The name is compared ignoring case.
-                return c.ytPx1Z()
+                return c.GetDisplayName()
                         .Equals(aab, StringComparison.InvariantCultureIgnoreCase);
             }
         }

@@ -111,9 +111,9 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A field is matched to a column by display name, ignoring case.
                                 // Columns whose internal name is bg.г() are skipped.
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
-                                    columnName = column.d6vDpZ();
+                                    columnName = column.GetInternalName();
                                     // Convert.ToString turns a missing or null field into an empty
                                     // string, which the branches below store as DBNull.
                                     value = System.Convert.ToString(item.GetListItemProperties()[columnName]);
@@ -184,7 +184,7 @@ namespace Pelvera.SPListX.Exporting
                                         // The attribute is looked up under the prefix bg.beu()
                                         // plus the column's internal name, HTML-decoded so that
                                         // escaped characters in that name match the XML attribute.
-                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
                                         if (element.HasAttribute(attributeName))
                                         {
                                             value = element.Attributes[attributeName].Value;
@@ -260,9 +260,9 @@ namespace Pelvera.SPListX.Exporting
                         {
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
-                                    columnName = column.d6vDpZ();
+                                    columnName = column.GetInternalName();
                                     value = System.Convert.ToString(folder.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
@@ -318,7 +318,7 @@ namespace Pelvera.SPListX.Exporting
                                     else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
                                     {
                                         XmlElement element = folder.__na9167ef792f304e3461429b5();
-                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
                                         if (element.HasAttribute(attributeName))
                                         {
                                             value = element.Attributes[attributeName].Value;
@@ -388,9 +388,9 @@ namespace Pelvera.SPListX.Exporting
                         {
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
-                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
-                                    columnName = column.d6vDpZ();
+                                    columnName = column.GetInternalName();
                                     value = System.Convert.ToString(file.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
@@ -446,7 +446,7 @@ namespace Pelvera.SPListX.Exporting
                                     else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
                                     {
                                         XmlElement element = file.OLJY9();
-                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
                                         if (element.HasAttribute(attributeName))
                                         {
                                             value = element.Attributes[attributeName].Value;
@@ -675,9 +675,9 @@ namespace Pelvera.SPListX.Exporting
             }
             finally
             {
-                // The row is only discarded when uGStPZ is set. Otherwise the next object reuses
+                // The row is only discarded when logColumnTable is set. Otherwise the next object reuses
                 // the row and keeps any values not overwritten.
-                if (uGStPZ != null)
+                if (logColumnTable != null)
                 {
                     qFzLeZ = null;
                 }
@@ -753,7 +753,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         pXiaR(folder);
                         var error = string.Empty;
-                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, Lg3ShZ, gu, listBaseType, listTemplateId, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, modifiedByAccount, gu, listBaseType, listTemplateId, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                         ns(folder);
                         MetadataRuleValidationResult result = nt(out error, hf, hk);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.FolderRuleSettings.ExportIfRuleSatisfied)
@@ -775,7 +775,7 @@ namespace Pelvera.SPListX.Exporting
                 // none.
                 if (folder.__n1fd7df15d30aa2581820c364() != null)
                 {
-                    iy = folder.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                    iy = folder.__n1fd7df15d30aa2581820c364().Id;
                 }
                 var folderPath = System.IO.Path.Combine(targetFolder, gp);
                 // This block runs whatever the rule decided, so the packaging folder and metadata
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
             }
             finally
             {
-                if (uGStPZ != null)
+                if (logColumnTable != null)
                 {
                     qFzLeZ = null;
                 }
@@ -1047,9 +1047,9 @@ namespace Pelvera.SPListX.Exporting
                     gv = item.__na9ab47c819acd40444456dc7();
                     hb = item.__n4c7869d08b6753c8fb8f4e0c();
                     jc = item.__naca6d4e37debfe7d592652fd();
-                    gy = item.xmaZdZ().BYp5WZ();
-                    listTemplateId = item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
-                    listBaseType = item.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
+                    gy = item.GetList().BYp5WZ();
+                    listTemplateId = item.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listBaseType = item.GetList().__n44743630dc4ac83e8f128480().ToString();
                     hOgfZZ = item.__n35486bd99d56c30be7b46863();
                     oAwdGZ = item.__nd8854e557838932bfe799d76().RelativeUrl;
                     BP2AZ = item.wnHs5Z();

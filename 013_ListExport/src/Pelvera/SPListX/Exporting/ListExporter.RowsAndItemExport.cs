@@ -229,7 +229,7 @@ namespace Pelvera.SPListX.Exporting
            {
                if (this.fz.PermissionOptions.ExportSitePermissions)
                {
-                   this.MetadataFileWriter.SetValue(this.ge, p_list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                   this.MetadataFileWriter.SetValue(this.ge, p_list.GetWeb().__n35486bd99d56c30be7b46863().ToString());
                    this.MetadataFileWriter.SetValue(this.gg, this.gc);
                    this.MetadataFileWriter.SetValue(this.gf, this.kv(true, false, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
@@ -366,7 +366,7 @@ namespace Pelvera.SPListX.Exporting
                p_listSchema = new eVnf1Z(p_list, this.fz.Metadata.MetadataColumns.AsReadOnly(), this.fz.Metadata.ExportMetadataColumns, false);
            }
            this.ej = p_listSchema.Eeava;
-           // gb is built only when read-only columns are excluded. It is keyed by d6vDpZ(), and
+           // gb is built only when read-only columns are excluded. It is keyed by GetInternalName(), and
            // for a duplicate key the first field wins.
            if (this.fz.Metadata.ExportMetadataColumns != Model.MetadataOptions.MetadataColumnOption.IncludeReadOnlyColumns) 
            {
@@ -380,8 +380,8 @@ namespace Pelvera.SPListX.Exporting
                    this.gb = new Hashtable();
                    foreach (ListField field in p_listSchema.azk)
                    {
-                       if(!this.gb.ContainsKey(field.d6vDpZ()))
-                           this.gb.Add(field.d6vDpZ(), new ac(field));
+                       if(!this.gb.ContainsKey(field.GetInternalName()))
+                           this.gb.Add(field.GetInternalName(), new ac(field));
                    }
                }
                catch (Exception ex)
@@ -561,7 +561,7 @@ namespace Pelvera.SPListX.Exporting
                 try
                 {
                     t_ItemSPListX = (ExportItem)p_itemObject;
-                    this.VQ4KzZ++;
+                    this.handledItemCount++;
                     this.ev++;
                     this.dw = b.ar.afp();
                     this.dx = (this.fz.FileOptions.ExportPhysicalFile) ? b.ar.afq() : b.ar.aff();
@@ -710,7 +710,7 @@ namespace Pelvera.SPListX.Exporting
                                                         // gv holds its value before kh writes the row.
                                                         this.gv = permTask.Result;
                                                     }
-                                                    this.kh(t_versionItemSPListX.zer9I().xmaZdZ(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), versionFilePath, p_uniqueId, false);
+                                                    this.kh(t_versionItemSPListX.zer9I().GetList(), t_versionItemSPListX.zer9I().GetListItemProperties(), t_versionItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), versionFilePath, p_uniqueId, false);
                                                 }
                                             }
                                         }
@@ -825,7 +825,7 @@ namespace Pelvera.SPListX.Exporting
                                         // The path given to kh mirrors the one jw builds below. A
                                         // change to a folder or naming rule in one place needs the
                                         // same change in the other.
-                                        this.kh(t_ItemSPListX.xmaZdZ(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), latestFilePath, p_uniqueId, true);
+                                        this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), latestFilePath, p_uniqueId, true);
                                         // kj runs only when kh leaves bWxRE at 1.
                                         if (this.bWxRE == 1)
                                             this.kj(t_ItemSPListX.__na125081a0ea7a5c88b26f709(), this.ef, this.df);

@@ -57,7 +57,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
+                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
                             }
                             // modifiedByName is declared outside the loop. If the lookup returns
                             // null, DisplayName gets the value found for an earlier rule, or an
@@ -69,15 +69,15 @@ namespace Pelvera.SPListX.Exporting
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                         {
 
-                            if (string.Equals(field.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = true;
 
                                 if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
-                                    subRule.DisplayName = field.ytPx1Z();
-                                    subRule.InternalName = field.d6vDpZ();
+                                    subRule.DisplayName = field.GetDisplayName();
+                                    subRule.InternalName = field.GetInternalName();
 
                                     string relation = subRule.Relation;
                                     string ruleOperator = rule.InternalRule;
@@ -203,7 +203,7 @@ namespace Pelvera.SPListX.Exporting
                         // On a SharePoint 2010 site a rule whose field cannot be found is treated
                         // as found. No missing-field message is logged and umLokZ is not cleared
                         // for it.
-                        if (!fieldFound && currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }
@@ -279,7 +279,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
+                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
                             }
                             rule.SubRules.DisplayName = modifiedByName;
                         }
@@ -288,15 +288,15 @@ namespace Pelvera.SPListX.Exporting
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                         {
 
-                            if (string.Equals(field.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 fieldFound = true;
 
                                 if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
-                                    subRule.DisplayName = field.ytPx1Z();
-                                    subRule.InternalName = field.d6vDpZ();
+                                    subRule.DisplayName = field.GetDisplayName();
+                                    subRule.InternalName = field.GetInternalName();
 
                                     string relation = subRule.Relation;
                                     string ruleOperator = rule.InternalRule;
@@ -412,7 +412,7 @@ namespace Pelvera.SPListX.Exporting
                                 break;
                             }
                         }
-                        if (!fieldFound && currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }

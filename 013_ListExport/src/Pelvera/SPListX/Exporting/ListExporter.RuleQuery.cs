@@ -171,10 +171,10 @@ namespace Pelvera.SPListX.Exporting
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
-                                // instead of jZmJJZ.
+                                // instead of ExportItemAndAttachments.
                                 if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
-                                    if (recurrenceData != null && !recurrenceData.xRXJGZ.Equals(be.atu(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())
+                                    if (recurrenceData != null && !recurrenceData.Id.Equals(be.atu(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())
                                     {
                                         status1 = false;
                                     }
@@ -189,7 +189,7 @@ namespace Pelvera.SPListX.Exporting
                                     if (status1)
                                     {
                                         string folderPath = lc(listItem.__n0e1977c003de40bf4804af25());
-                                        jZmJJZ(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
+                                        ExportItemAndAttachments(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
                                         CZZm0Z(tempList);
 
                                         E1WXf = tempList + be.afq();
@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             if (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                             {
-                                                le(listItem.xmaZdZ(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
+                                                le(listItem.GetList(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
                                             }
                                         }
 
@@ -217,10 +217,10 @@ namespace Pelvera.SPListX.Exporting
                                 }
                             }
 
-                            // Items whose xmaZdZ type value is 108 never create a folder here.
+                            // Items whose GetList type value is 108 never create a folder here.
                             // They go to the else branch, which calls CZZm0Z with dq temporarily
                             // cut back by one path segment.
-                            if (umLokZ == true && listItem.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            if (umLokZ == true && listItem.GetList().__nc70b9b68fafe49b265fd7b7b() != 108)
                             {
                                 if (createItemFolder && hc.FileOptions.ExportPhysicalFile)
                                 {
@@ -514,7 +514,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                if (listItem.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                                if (listItem.GetList().__nc70b9b68fafe49b265fd7b7b() == 108)
                                 {
                                     string listRootFolder = dq;
                                     // dq is expected to contain the be.ζ() separator. LastIndexOf
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
                                     // content checks below still run. dq is restored after CZZm0Z
                                     // so later code sees the full path.
                                     dq = listRootFolder.Substring(0, listRootFolder.LastIndexOf(be.ζ()));
-                                    CZZm0Z(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709());
+                                    CZZm0Z(listItem.GetList().__na125081a0ea7a5c88b26f709());
                                     dq = listRootFolder;
                                 }
 
@@ -535,7 +535,7 @@ namespace Pelvera.SPListX.Exporting
                                     // -4 marks an item skipped because of gd. es is cleared along
                                     // with it.
                                     bWxRE = -4;
-                                    ef = be.aug() + listItem.xmaZdZ().__na125081a0ea7a5c88b26f709() + be.auh();
+                                    ef = be.aug() + listItem.GetList().__na125081a0ea7a5c88b26f709() + be.auh();
                                     es = 0;
                                 }
 
@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // On an SP2007 site the rule query is dropped unless the currentList type
                             // value is 101, so every item is requested unfiltered.
-                            if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                                 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                itemsRequest = new ListCollector<t>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                itemsRequest = new ListCollector<t>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
@@ -692,7 +692,7 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = be.ajz();
                             }
 
-                            if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                                 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                userItemsRequest = new ListCollector<p>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                userItemsRequest = new ListCollector<p>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
@@ -708,11 +708,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             finally
                             {
@@ -767,7 +767,7 @@ namespace Pelvera.SPListX.Exporting
                             clImz = be.ajl();
                         }
 
-                        if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                        if (currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                             && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             clImz = String.Empty;
@@ -775,17 +775,17 @@ namespace Pelvera.SPListX.Exporting
                         }
                         try
                         {
-                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                 currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
                             hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         finally
                         {
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
             finally
@@ -826,7 +826,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
 
@@ -895,7 +895,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 if (andArray[counter].Contains(rule.InternalRule.TrimEnd(splitChars)))
                                 {
-                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, iRmysZ, ref hn);
+                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, listColumns, ref hn);
                                 }
                                 else
                                 {
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     andOperater = null;
                                     joinOperater = null;
-                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, iRmysZ, ref hn);
+                                    b.ae.tq(rule, ref andOperater, ref joinOperater, ref clImz, listColumns, ref hn);
                                 }
                             }
                             if (joinOperater != null)
@@ -957,7 +957,7 @@ namespace Pelvera.SPListX.Exporting
                             gr = new List<b.f>();
                             // No group separator in the expression, so ty builds the query from
                             // the whole rule list in one pass.
-                            b.ae.ty(rules, ref clImz, iRmysZ, ref hn);
+                            b.ae.ty(rules, ref clImz, listColumns, ref hn);
                         }
 
                         return;
@@ -985,13 +985,13 @@ namespace Pelvera.SPListX.Exporting
                     ruleFilter.yt = string.Empty;
                     string eventValue = string.Empty;
                     b.ae.tu(rule.DisplayRule, ref ruleFilter.yt, ref eventValue);
-                    // Each rule's placeholder yt is replaced by the matching field's d6vDpZ()
+                    // Each rule's placeholder yt is replaced by the matching field's GetInternalName()
                     // value when a field matches. Otherwise it is replaced by the eventValue
                     // parsed from the rule.
-                    IEnumerable<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> field = iRmysZ.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>().Where(ruleFilter.ZJmZmZ);
+                    IEnumerable<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> field = listColumns.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>().Where(ruleFilter.ZJmZmZ);
                     if (field.Count() > 0)
                     {
-                        clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().d6vDpZ());
+                        clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().GetInternalName());
                     }
                     else
                     {

@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
                     // exactly; adding or moving a field here without changing the table schema
                     // makes Rows.Add throw, and the catch below would hide it.
                     ZKG82Z = S7Jev.Rows.Add(new object[]{dv, E1WXf.ToLower(), dz,
-                        stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb, fc, fd,
+                        stringFieldValue, writtenFileName, en, SYKVk, eu, handledItemCount, ez, fa, fb, fc, fd,
                         NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,xmw2z,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
                     // instead of adding another.
@@ -69,7 +69,7 @@ namespace Pelvera.SPListX.Exporting
                     // in this array must stay in the same order as the ones used by Rows.Add
                     // above.
                     ZKG82Z.ItemArray = new object[]{dv, E1WXf.ToLower(), dz,
-                    stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb,
+                    stringFieldValue, writtenFileName, en, SYKVk, eu, handledItemCount, ez, fa, fb,
                     fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,xmw2z,fl,ed};
                 }
                 // Accepting changes on both the table and its data set before writing means the
@@ -214,7 +214,7 @@ namespace Pelvera.SPListX.Exporting
             KUZEz = DateTime.Now;
             hi = DateTime.Now;
             hj = string.Empty;
-            Lg3ShZ = string.Empty;
+            modifiedByAccount = string.Empty;
             hk = string.Empty;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
@@ -327,7 +327,7 @@ namespace Pelvera.SPListX.Exporting
 
             // This is the percent that one item adds to the progress. For example, 40 items gives
             // 1/40*100 = 2.5. When fn is 0, double division yields infinity instead of throwing.
-            NEChGZ = (double)1 / (double)fn * 100;
+            percentPerStep = (double)1 / (double)fn * 100;
 
             azr = 1;
             azs = 0;
@@ -888,25 +888,25 @@ namespace Pelvera.SPListX.Exporting
                                             if (remoteObjectType == RemoteObjectType.RecycleBin)
                                             {
                                                 currentList = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                                                ppyWz = currentList.KsvQaZ();
+                                                ppyWz = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
                                                 __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                                                currentList = folder.xmaZdZ();
-                                                ppyWz = currentList.KsvQaZ();
+                                                currentList = folder.GetList();
+                                                ppyWz = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
                                                 __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a file = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                                                currentList = file.xmaZdZ();
-                                                ppyWz = currentList.KsvQaZ();
+                                                currentList = file.GetList();
+                                                ppyWz = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
                                                 __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                                                currentList = documentSetVersion.xmaZdZ();
-                                                ppyWz = currentList.KsvQaZ();
+                                                currentList = documentSetVersion.GetList();
+                                                ppyWz = currentList.GetWeb();
                                             }
 
                                             // currentList is null here when the object type is none of
@@ -956,10 +956,10 @@ namespace Pelvera.SPListX.Exporting
                                 if (currentList != null)
                                 {
                                     PrepareCustomMetadataRuleTableStructure();
-                                    iRmysZ = currentList.__nec6e1c77fb34b500939e1aa0();
+                                    listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
                                     b.x.jYmgP = currentList.b3xyB();
                                     b.x.baf = currentList.__n44743630dc4ac83e8f128480();
-                                    b.x.bae = currentList.KsvQaZ();
+                                    b.x.bae = currentList.GetWeb();
                                     if (jk(filterParam) == ProcessState.Break)
                                     {
                                         break;
@@ -1062,8 +1062,8 @@ namespace Pelvera.SPListX.Exporting
                     {
                         __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remotelist;
 
-                        eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.xmaZdZ().BYp5WZ());
-                        eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.KsvQaZ().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.GetList().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), documentSetVersion.__na9ab47c819acd40444456dc7());
                         // The timestamp is taken at the time this method is called, not at the
@@ -1076,8 +1076,8 @@ namespace Pelvera.SPListX.Exporting
                     {
                         __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remotelist;
 
-                        eventTitle = eventTitle.Replace(b.ar.adv(), folder.xmaZdZ().BYp5WZ());
-                        eventTitle = eventTitle.Replace(b.ar.aeb(), folder.KsvQaZ().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.adv(), folder.GetList().BYp5WZ());
+                        eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aec(), fz.PF7lmZ());
                         eventTitle = eventTitle.Replace(b.ar.aiw(), folder.__na9ab47c819acd40444456dc7());
                         eventTitle = eventTitle.Replace(b.ar.adw(), System.DateTime.Now.ToString(b.ar.adx()));

@@ -62,8 +62,8 @@ namespace Pelvera.SPListX.Exporting
 							tc.kw = "";
 							tc.kx = "";
 							tc.la = DateTime.Now;
-							// VQ4KzZ and lq count attempts, while lw counts successful downloads.
-							tc.VQ4KzZ++;
+							// handledItemCount and lq count attempts, while lw counts successful downloads.
+							tc.handledItemCount++;
 							tc.lq++;
 
 							// creating empty file
@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.kx = bg.aes();
 					}
 					// Progress is forced to 100 so the display completes whatever the result.
-					tc.j1TU1Z = 100;
+					tc.currentStepPercent = 100;
 					tc.Lrplb();
 					tc.ri();
 					tc.rj();

@@ -86,7 +86,7 @@ namespace Pelvera.SPListX.Exporting
                                 KSsPu = listInfo.__na125081a0ea7a5c88b26f709();
                                 currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
                                 E1WXf = listInfo.__na125081a0ea7a5c88b26f709();
-                                iRmysZ = listInfo.__nec6e1c77fb34b500939e1aa0();
+                                listColumns = listInfo.__nec6e1c77fb34b500939e1aa0();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
                                 // Root folder creation is forced on while this site is exported;
@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
-                    object remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -316,7 +316,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (nv(currentList))
                             {
-                                jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
+                                ExportItemAndAttachments(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
                             }
                             else
                             {
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
                     kx = bg.aer();
                 else if (mh == ExportResult.InCompleteByCancellation)
                     kx = bg.aes();
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 ri();
                 rj();
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
                     // up here by URL.
                     if (objectType == default(RemoteObjectType))
                     {
-                        remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     }
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
                         KSsPu = web.__na125081a0ea7a5c88b26f709();
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -475,7 +475,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (nv(currentList))
                             {
-                                jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
+                                ExportItemAndAttachments(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
                             }
                             else
                             {
@@ -612,7 +612,7 @@ namespace Pelvera.SPListX.Exporting
                     kx = bg.aer();
                 else if (mh == ExportResult.InCompleteByCancellation)
                     kx = bg.aes();
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 ri();
                 rj();
@@ -775,7 +775,7 @@ namespace Pelvera.SPListX.Exporting
                 // Progress is forced to 100 and the counters are reset after the mapping. Another
                 // task run on this instance then starts from zero.
                 ln = true;
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 XTG6kZ = 0;
                 GfrrfZ = 0;

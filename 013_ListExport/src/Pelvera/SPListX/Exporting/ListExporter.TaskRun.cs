@@ -71,7 +71,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
 
                     RemoteObjectType objectType = (RemoteObjectType)0;
-                    object requestObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object requestObject = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
@@ -115,7 +115,7 @@ namespace Pelvera.SPListX.Exporting
                             // character after it. With a prefix of length 20, the relative path
                             // starts at index 21. When KSsPu is no longer than the prefix, the
                             // relative path is empty.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)),
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -151,7 +151,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (lo(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1),
+                            sHOnLZ(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -253,7 +253,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (lo(currentList))
                             {
-                                jZmJJZ(gc, enteredFile, 1, requestObject, false, System.Guid.Empty);
+                                ExportItemAndAttachments(gc, enteredFile, 1, requestObject, false, System.Guid.Empty);
                             }
                             else
                             {
@@ -302,7 +302,7 @@ namespace Pelvera.SPListX.Exporting
                 else if (fl == ExportResult.InCompleteByCancellation)
                     ec = b.ar.ahu();
 
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
                 ja();
                 jb();
@@ -479,7 +479,7 @@ namespace Pelvera.SPListX.Exporting
                 else if (fl == ExportResult.InCompleteByCancellation) runResult = RunTaskResult.InCompleteByCancellation;
 
                 es = true;
-                j1TU1Z = 100;
+                currentStepPercent = 100;
                 Lrplb();
             }
             catch (Exception ex)
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
         private void LogMetadata(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 eListManager, System.Guid ViewId)
         {
             ai viewScope = new ai();
-            viewScope.qZeRRZ = this;
+            viewScope.parentExporter = this;
             viewScope.Bmtde = null;
             List<MetadataColumn> availableColumnsList = new List<MetadataColumn>();
             ListViewInformation listViewInformation = new ListViewInformation();
@@ -688,9 +688,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         viewFields.Add(field);
                         // A field key that appears more than once keeps its first entry in gb.
-                        if (!gb.Contains(field.d6vDpZ()))
+                        if (!gb.Contains(field.GetInternalName()))
                         {
-                            gb.Add(field.d6vDpZ(), new ac(field));
+                            gb.Add(field.GetInternalName(), new ac(field));
                         }
                         availableColumnsList.Add(new MetadataColumn(field));
                     }
@@ -707,9 +707,9 @@ namespace Pelvera.SPListX.Exporting
                     gb = new Hashtable();
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
                     {
-                        if (!gb.Contains(field.d6vDpZ()))
+                        if (!gb.Contains(field.GetInternalName()))
                         {
-                            gb.Add(field.d6vDpZ(), new ac(field));
+                            gb.Add(field.GetInternalName(), new ac(field));
                         }
                     }
                 }
@@ -722,9 +722,9 @@ namespace Pelvera.SPListX.Exporting
                 gb = new Hashtable();
                 foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
                 {
-                    if (!gb.Contains(field.d6vDpZ()))
+                    if (!gb.Contains(field.GetInternalName()))
                     {
-                        gb.Add(field.d6vDpZ(), new ac(field));
+                        gb.Add(field.GetInternalName(), new ac(field));
                     }
                     availableColumnsList.Add(new MetadataColumn(field));
                 }
@@ -767,17 +767,17 @@ namespace Pelvera.SPListX.Exporting
                                         MetadataFileWriter = new imJFq((IMetadataTracker)this); else MetadataFileWriter = new Mou8UZ(this); break;
                                 case MetadataOptions.MetadataFileType.XML: MetadataFileWriter = new NaK7n((IMetadataTracker)this); break;
                             }
-                            fileScope.y55asZ = string.Empty;
+                            fileScope.metadataFileName = string.Empty;
                             if (!String.IsNullOrEmpty(viewScope.Bmtde))
-                                fileScope.y55asZ = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f(), kb(viewScope.Bmtde));
+                                fileScope.metadataFileName = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f(), kb(viewScope.Bmtde));
                             else
-                                fileScope.y55asZ = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f());
+                                fileScope.metadataFileName = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f());
 
                             // The timestamp is added to the name before the existence check below.
                             // This means a timestamped name usually points to a new file rather
                             // than an existing one to append to.
                             if (fz.Metadata.TagTimeStampMetadataFile)
-                                fileScope.y55asZ = String.Format(b.ar.aeu(), fileScope.y55asZ, System.DateTime.Now.ToString(b.ar.adx()));
+                                fileScope.metadataFileName = String.Format(b.ar.aeu(), fileScope.metadataFileName, System.DateTime.Now.ToString(b.ar.adx()));
 
                             if (ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile &&
                                 fz.PermissionOptions.ExportPermission)
@@ -793,25 +793,25 @@ namespace Pelvera.SPListX.Exporting
 
                             }
 
-                            string metadataFileNameWithPath = string.Format(b.ar.agm(), fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, fz.Metadata.MetadataFileFormat);
+                            string metadataFileNameWithPath = string.Format(b.ar.agm(), fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, fz.Metadata.MetadataFileFormat);
                             // Append is used only when the option is set and the file already
                             // exists. Otherwise CreateNew is used, which throws if the file
                             // appeared in the meantime; that exception is caught below and its
                             // message is stored in gl.
                             if (fz.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFileNameWithPath))
                             {
-                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
                                 ke(eListManager);
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
-                                    d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
+                                    d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
                                     xmlMgr.vLxPR();
                                     xmlMgr.wTKg1();
                                 }
                             }
                             else
                             {
-                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
                                 MetadataFileWriter.azn = 1;
                                 OpPMz = 1;
                                 ke(eListManager);
@@ -829,10 +829,10 @@ namespace Pelvera.SPListX.Exporting
                                         metadataFileTitle = metadataFileTitle.Remove(indexOfExtension);
                                     }
                                 }
-                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, fileScope.y55asZ, ViewId, metadataFileTitle);
+                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, fileScope.metadataFileName, ViewId, metadataFileTitle);
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
-                                    d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
+                                    d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
                                     xmlMgr.vLxPR();
                                     xmlMgr.wTKg1();
                                 }

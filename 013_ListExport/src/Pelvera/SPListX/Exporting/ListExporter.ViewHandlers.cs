@@ -176,7 +176,7 @@ namespace Pelvera.SPListX.Exporting
 						td.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
 						// Get spListItem
-						if ((int)currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
 						{
 							listItem = currentList.FFk8VZ(itemResult.yOvfbZ());
 						}
@@ -214,10 +214,10 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// A progress line is logged every 100 attempts, never at zero.
-					if ((td.VQ4KzZ != 0)
-						&& (td.VQ4KzZ % 100 == 0))
+					if ((td.handledItemCount != 0)
+						&& (td.handledItemCount % 100 == 0))
 					{
-						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.VQ4KzZ);
+						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.handledItemCount);
 					}
 				}
 				catch (Exception caught)
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
 				
 				td = runnerCore;
 				currentList = sourceList;
-				ppyWz = currentList.KsvQaZ();
+				ppyWz = currentList.GetWeb();
 				G5yZ2 = destinationUrl;
 				QhSTl = parentENodePath;
 
@@ -552,7 +552,7 @@ namespace Pelvera.SPListX.Exporting
 					try
 					{
 						// Get spFolderItem
-						if ((int)currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
 						{
 							foldeListItemr = currentList.Ifpm9(itemResult.yOvfbZ());
 						}

@@ -289,12 +289,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						// A file may not take a destination content type whose ID starts with this
 						// prefix. The folder overload requires the opposite.
-						if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+						if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
-							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
+							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
+							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
 						{
@@ -304,10 +304,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					if (_destinationContentType == null)
 					{
 						// The missing type is added only if the x64 updater can update system
-						// metadata or the value read through the destination list's KsvQaZ chain
+						// metadata or the value read through the destination list's GetWeb chain
 						// is above 1. When that value is 1 or less, this condition guarantees
 						// _x64updater is not null further down.
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 						{
 							// Only FromSource tries to add the type. With any other
 							// option, the method returns an empty string and leaves the content
@@ -321,7 +321,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								// When the value is above 1, the destination list associates the
 								// source type itself. Otherwise the x64 updater associates it by
 								// name.
-								if ((int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
 									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
@@ -366,12 +366,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									// The type is looked up again after the association, so the
 									// newly added type is the one applied.
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
-									if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
-										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
+										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
+										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{
@@ -413,13 +413,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					if (_destinationContentType != null)
 					{
 						_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-						_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
+						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+						_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
+						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 					}
 					if (_destinationContentType == null)
 					{
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 						{
 							if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.FromSource)
 							{
@@ -427,7 +427,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
 								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
-								if ((int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
 									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
@@ -467,12 +467,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								{
 									_destinationList.__n0bbd361442aae25a93022d76();
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
-									if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
-										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
+										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
+										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{
@@ -513,12 +513,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
-						if (_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+						if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
-							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
+							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
+							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
 						{
@@ -527,7 +527,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					if (_destinationContentType == null)
 					{
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 						{
 							if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.FromSource)
 							{
@@ -535,7 +535,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
 								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
-								if ((int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
+								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
 									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
@@ -575,12 +575,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								{
 									_destinationList.__n0bbd361442aae25a93022d76();
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
-									if (_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
+									if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
-										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
+										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
+										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{

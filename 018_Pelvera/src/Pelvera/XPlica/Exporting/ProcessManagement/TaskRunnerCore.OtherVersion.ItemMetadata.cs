@@ -328,7 +328,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             if (this.ez && this.gi != null)
             {
-                MetadataValidationMessage = PZzPXZ(listItem, this.gi, out ey);
+                MetadataValidationMessage = ApplyLookupRow(listItem, this.gi, out ey);
                 // ubryP turns on once any metadata summary text exists, and it stays on once set.
                 ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
@@ -338,10 +338,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             MetadataValidationMessage = hq(MetadataValidationMessage, lc(listItem, ref ey));
             ubryP = ubryP || MetadataValidationMessage != string.Empty;
 
-            if (rows != null && rows.Length != 0 && !string.IsNullOrEmpty(u0tZSZ))
+            if (rows != null && rows.Length != 0 && !string.IsNullOrEmpty(attachmentColumn))
             {
                 // A DBNull cell becomes an empty string, which avoids a literal "null" text.
-                G9UG9 = System.DBNull.Value.Equals(gi[u0tZSZ]) ? "" : gi[u0tZSZ].ToString();
+                G9UG9 = System.DBNull.Value.Equals(gi[attachmentColumn]) ? "" : gi[attachmentColumn].ToString();
             }
 
             ld(listItem);
@@ -492,7 +492,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 ci = s8MOg.p.afa();
                 ck = listItem.__na125081a0ea7a5c88b26f709();
 
-                if (dv.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
+                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
                 {
                     updateDetails = lj(listItem);
                     // The remote write is used only when there is something to send: FKqCY,
@@ -693,7 +693,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Applies one lookup row to a file and returns the change summary, or an empty string when
         /// nothing was recorded. Fields that are null or match acz, ada or adb are skipped.
         /// </summary>
-        private string PZzPXZ(r61hVZ.__n39ffb7a14bf91d51421f087a file, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.__n39ffb7a14bf91d51421f087a file, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
@@ -711,9 +711,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         field = du.ExternalSourceAssociatedFields[column];
 
-                        if (field == null || string.Compare(s8MOg.p.acz(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.ada(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.adb(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (field == null || string.Compare(s8MOg.p.acz(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.ada(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.adb(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             continue;
 
                         string value = row[column].ToString();
@@ -742,7 +742,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return string.Empty;
         }
 
-        private string PZzPXZ(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, System.Data.DataRow row, out bool hasChanges)
+        private string ApplyLookupRow(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, System.Data.DataRow row, out bool hasChanges)
         {
             System.Text.StringBuilder summary = new System.Text.StringBuilder();
 
@@ -761,9 +761,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         field = du.ExternalSourceAssociatedFields[column];
 
-                        if (field == null || string.Compare(s8MOg.p.acz(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.ada(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
-                            string.Compare(s8MOg.p.adb(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                        if (field == null || string.Compare(s8MOg.p.acz(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.ada(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 ||
+                            string.Compare(s8MOg.p.adb(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             continue;
 
                         string value = row[column].ToString();
@@ -879,7 +879,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // in the summary instead of as exceptions.
                             message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                         }
-                        file.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), storedValue);
+                        file.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
                     }
                 }
             }
@@ -937,11 +937,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // value is written.
                     if (dv.__n44743630dc4ac83e8f128480() == 1)
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), storedValue);
+                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
                     }
                     else
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), assignedValue);
+                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
                     }
 
                 }
@@ -1009,8 +1009,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 value = value.Trim();
                                 System.DateTime date = System.Convert.ToDateTime(value);
-                                if (dv.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
-                                    && !string.Equals(field.ytPx1Z(), s8MOg.p.yv(), System.StringComparison.InvariantCultureIgnoreCase))
+                                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
+                                    && !string.Equals(field.GetDisplayName(), s8MOg.p.yv(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     // Shifts the date back by dv.b3xyB() minutes; for example, if
                                     // it returns 60, then 10:00 becomes 09:00. This shift is not
@@ -1024,7 +1024,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 System.DateTime date = System.Convert.ToDateTime(value);
                                 // Values without the marker are shifted only for SharePoint11
                                 // targets.
-                                if (dv.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
+                                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
                                 {
                                     date = date.AddMinutes((double)(-(dv.b3xyB())));
                                 }
@@ -1041,11 +1041,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                     }
                     if (setValue)
-                        listItem.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), assignedValue);
+                        listItem.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
 
                     // Assigning the field named Ι also sets aet to fn and records fn in fr, which
                     // G6XRp and kz later use.
-                    if ((field.d6vDpZ() == s8MOg.p.Ι()))
+                    if ((field.GetInternalName() == s8MOg.p.Ι()))
                     {
                         listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.aet(), fn);
                         fr = fn;

@@ -71,7 +71,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             // Earlier versions are walked only when the setting is not
                             // LatestVersion and the value read from s_list through this chain is
                             // at least 1.
-                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1) {
+                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1) {
                                 using (r61hVZ.pFFjOZ versions = s_list.SLiTX()) {
                                     // Worked example for LastNVersions: with 10 versions and
                                     // VersionNRange 3, startindex becomes 10 - 3 + 1 = 8. The loop
@@ -481,9 +481,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string sQuery = string.Empty;
             try {
                 if (sMigrationSettings.ItemOptions.SpecificReferenceOption == Pelvera.XPlica.Exporting.Model.SpecificReferenceOption.ThisSite) {
-                    if (string.Equals(sSourceList.KsvQaZ().__n35486bd99d56c30be7b46863(), sMigrationSettings.ItemOptions.siteUrl)) {
+                    if (string.Equals(sSourceList.GetWeb().__n35486bd99d56c30be7b46863(), sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
-                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.KsvQaZ().__n35486bd99d56c30be7b46863().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
+                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.GetWeb().__n35486bd99d56c30be7b46863().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
                     } else {
                         sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ;
@@ -522,11 +522,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             // A null field value throws here, and the catch block then leaves
                             // sColumnValue empty.
-                            sColumnValue = s_spitemad.GetListItemProperties()[item.d6vDpZ()].ToString();
+                            sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
                             if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 // For a user column, only the text after the first separator is
                                 // kept. If the target site cannot resolve that login, the stripped
@@ -534,7 +534,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.KsvQaZ().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
@@ -555,7 +555,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 dTmp = dTmp.AddMinutes(-(sTargetList.b3xyB()));
                                 sColumnValue = dTmp.ToString(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxbbZ);
                                 break;
-                            } else if (item.ytPx1Z() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
+                            } else if (item.GetDisplayName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
                                 // When the separator is absent, LastIndexOf returns -1 and
                                 // Substring throws. The catch block then empties the value.
                                 sColumnValue = sColumnValue.Substring(0, sColumnValue.LastIndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.inTaZ));
@@ -582,14 +582,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
-                            sColumnValue = s_spitemad.GetListItemProperties()[item.d6vDpZ()].ToString();
+                            sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
                             if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.KsvQaZ().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
@@ -606,7 +606,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 dTmp = dTmp.AddMinutes(-(sTargetList.b3xyB()));
                                 sColumnValue = dTmp.ToString(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxbbZ);
                                 break;
-                            } else if (item.ytPx1Z() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
+                            } else if (item.GetDisplayName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqoPGz) {
                                 sColumnValue = sColumnValue.Substring(0, sColumnValue.LastIndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.inTaZ));
                                 break;
                             }
@@ -628,9 +628,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
-                            FindTargetColumnItem(item.ytPx1Z());
+                            FindTargetColumnItem(item.GetDisplayName());
                             break;
                         }
                     }
@@ -648,7 +648,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 if (sTargetList.__nec6e1c77fb34b500939e1aa0() != null) {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sTargetList.__nec6e1c77fb34b500939e1aa0()) {
-                        if (string.Compare(item.ytPx1Z(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
+                        if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColItem = item;
                             break;
                         }
@@ -793,12 +793,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 spfilead = sTargetList.r0cFN(s_designated_path, nonascii_char_path);
                 if (sTargetList.__n7fdda53cd8d6e63ad811fd09()) {
-                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.KsvQaZ().__n35486bd99d56c30be7b46863(), spfilead.__na125081a0ea7a5c88b26f709());
+                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().__n35486bd99d56c30be7b46863(), spfilead.__na125081a0ea7a5c88b26f709());
                     if (!string.IsNullOrEmpty(ssite_url)) {
                         // The site URL plus one character is cut off to make the folder relative.
                         // Example: with a 20-character site URL, the relative part starts at index
                         // 21. This assumes the routed URL starts with the site URL.
-                        srelative_url = ssite_url.Substring(sTargetList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1);
+                        srelative_url = ssite_url.Substring(sTargetList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1);
                         dest_path = srelative_url + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + s_designated_path;
                     }
                 }
