@@ -91,8 +91,8 @@ Namespace Launcher
                 Dim exException As Exception = e.Exception
                 ' Failures while logging are swallowed, so reporting an unhandled exception cannot
                 ' raise another.
-                If eWkNW() IsNot Nothing Then
-                    eWkNW().WriteToLog(ResourceTable.Έ(), ResourceTable.Ό(), exException)
+                If GetErrorLogWriter() IsNot Nothing Then
+                    GetErrorLogWriter().WriteToLog(ResourceTable.Έ(), ResourceTable.Ό(), exException)
                 End If
             Catch exLog As Exception
             End Try
@@ -144,8 +144,8 @@ Namespace Launcher
         Private Sub OnThreadException(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs)
             Try
                 Dim exException As Exception = e.Exception
-                If eWkNW() IsNot Nothing Then
-                    eWkNW().WriteToLog(ResourceTable.Έ(), ResourceTable.Ή(), exException)
+                If GetErrorLogWriter() IsNot Nothing Then
+                    GetErrorLogWriter().WriteToLog(ResourceTable.Έ(), ResourceTable.Ή(), exException)
                 End If
             Catch ex As Exception
             End Try

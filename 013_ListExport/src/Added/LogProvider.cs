@@ -8,7 +8,7 @@ namespace Diagnostics
         private static readonly LogProvider instance = new LogProvider();
 
         public static LogProvider GetInstance() { return instance; }
-        public static LogProvider eWkNW() { return instance; }
+        public static LogProvider GetErrorLogWriter() { return instance; }
         public static LogProvider GetManager() { return instance; }
         public static LogProvider GetLogger() { return instance; }
         public static LogProvider Instance() { return instance; }

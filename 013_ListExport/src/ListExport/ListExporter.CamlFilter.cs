@@ -64,7 +64,7 @@ namespace ListExport
 			catch (Exception ex)
 			{
 				// Any failure is only logged, and columns added before the failure remain.
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2112(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2112(), ex.Message);
 			}
 		}
 
@@ -347,7 +347,7 @@ namespace ListExport
 									{
 										this.umLokZ = false;
 										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
-										LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
+										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
 								}
@@ -379,7 +379,7 @@ namespace ListExport
 									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
-								LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ge);
 							}
 						}
 						// The filter is rebuilt from all rules after every rule, so the field
@@ -392,7 +392,7 @@ namespace ListExport
 			}
 			catch (Exception ex)
 			{
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), ex.Message);
 			}
 		}
 
@@ -671,7 +671,7 @@ namespace ListExport
 									{
 										this.umLokZ = false;
 										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
-										LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
+										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
 								}
@@ -696,7 +696,7 @@ namespace ListExport
 									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
-								LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ge);
 							}
 						}
 						stringBuilder.Append(rule.InternalRule + StringTable.ж());
@@ -706,7 +706,7 @@ namespace ListExport
 			}
 			catch (Exception ex)
 			{
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), ex.Message);
 			}
 		}
 
@@ -860,7 +860,7 @@ namespace ListExport
 			catch (Exception ex)
 			{
 				flag = false;
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText1842(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText1842(), ex.Message);
 			}
 			return flag;
 		}
@@ -1005,7 +1005,7 @@ namespace ListExport
 			catch (Exception ex)
 			{
 				// Errors are only logged, so gc may hold partly replaced placeholders.
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1812(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1812(), ex.Message);
 			}
 		}
 
@@ -1122,7 +1122,7 @@ namespace ListExport
 			}
 			catch (Exception ex)
 			{
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1732(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1732(), ex.Message);
 			}
 		}
 	}

@@ -205,7 +205,7 @@ namespace ListExport
                             // folder times that were collected.
                             if (spWeb != null && spWeb.IsHidden() && !isFolder)
                             {
-                                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText312(), StringTable.ReadText106(), string.Format(StringTable.ReadText313(), spWeb.BYp5WZ()));
+                                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText312(), StringTable.ReadText106(), string.Format(StringTable.ReadText313(), spWeb.BYp5WZ()));
                                 return false;
                             }
 
@@ -297,7 +297,7 @@ namespace ListExport
                 {
                     // A failure inside folder handling is only logged, so the binary-data step
                     // below still runs with whatever state was reached.
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText319(), StringTable.ReadText320(), ex.Message);
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText319(), StringTable.ReadText320(), ex.Message);
                 }
 
                 #region Storing Binary Data
@@ -315,7 +315,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText321(), new object[] { ex.Message, ExportEnvironment.KsvQaZ().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText321(), new object[] { ex.Message, ExportEnvironment.KsvQaZ().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
             }
             finally
             {
@@ -353,7 +353,7 @@ namespace ListExport
                 }
                 catch (Exception ex)
                 {
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText322(), new object[] { ex.Message, ExportEnvironment.KsvQaZ().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText322(), new object[] { ex.Message, ExportEnvironment.KsvQaZ().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
                 }
 
                 #endregion
@@ -547,7 +547,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText309(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText309(), ex.Message);
             }
         }
 
@@ -613,7 +613,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText071(), StringTable.ReadText301(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText071(), StringTable.ReadText301(), ex.Message);
             }
             return MetadataDetailsForVariableFilter;
         }
@@ -636,7 +636,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText071(), StringTable.ReadText297(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText071(), StringTable.ReadText297(), ex.Message);
             }
             // DateTime.MinValue on failure makes every later date pass a ">= start" check.
             return DateTime.MinValue;
@@ -728,7 +728,7 @@ namespace ListExport
 
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText071(), StringTable.ReadText295(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText071(), StringTable.ReadText295(), ex.Message);
             }
             return dtDate;
         }
@@ -761,7 +761,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText294(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText294(), ex.Message);
             }
             return fieldChoice;
         }

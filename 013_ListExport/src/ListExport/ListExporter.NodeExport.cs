@@ -69,7 +69,7 @@ namespace ListExport
                     catch (Exception c)
                     {
 
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText240(), new object[] { StringTable.ReadText241(), c.Message });
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText240(), new object[] { StringTable.ReadText241(), c.Message });
                         blnSuccessfulExport = false;
                     }
 
@@ -137,14 +137,14 @@ namespace ListExport
                     }
                     catch (Exception e)
                     {
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText240(), e.Message);
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText240(), e.Message);
                     }
 
                 }
             }
             catch (Exception e)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText240(), e.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText240(), e.Message);
             }
         }
         #endregion
@@ -180,7 +180,7 @@ namespace ListExport
                     }
                     catch (Exception e)
                     {
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText238(), e.Message);
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText238(), e.Message);
                     }
 
                 }
@@ -189,7 +189,7 @@ namespace ListExport
             }
             catch (Exception e)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText239(), e.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText239(), e.Message);
             }
         }
         #endregion
@@ -308,7 +308,7 @@ namespace ListExport
                                 // A null context still writes an error row with code -700 and
                                 // saves the summary and dataset before moving on to the next
                                 // entry.
-                                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText234(), StringTable.ReadText235());
+                                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText234(), StringTable.ReadText235());
                                 strListname = string.Empty;
                                 bWxRE = -700;
                                 xmw2z = strSPURL;
@@ -325,7 +325,7 @@ namespace ListExport
                         }
                         catch (Exception e)
                         {
-                            Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText234(), new object[] { StringTable.ReadText237(), e.Message });
+                            Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText234(), new object[] { StringTable.ReadText237(), e.Message });
                         }
                     }
                 }
@@ -333,7 +333,7 @@ namespace ListExport
             }
             catch (Exception e)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText234(), e.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText234(), e.Message);
             }
             return ListExporter.ProcessState.None;
 
@@ -381,7 +381,7 @@ namespace ListExport
                     // cast and the type must always match.
                     objSearchResults = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
                     {
                         bon = 1;
@@ -688,7 +688,7 @@ namespace ListExport
             }
             catch (Exception e)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), e.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), e.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -765,7 +765,7 @@ namespace ListExport
                             AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
                             SaveSummaryRow();
                             SaveDataSetFile();
-                            Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), KSsPu });
+                            Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), KSsPu });
                         }
 
                     }
@@ -1040,7 +1040,7 @@ namespace ListExport
             }
             catch (Exception e)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), e.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), e.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -1084,7 +1084,7 @@ namespace ListExport
                         hv = JoinPath(hv, StringTable.ReadText222() + e.Message);
                         MUwWw++;
 
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText223(), e.Message);
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText223(), e.Message);
                     }
                     finally
                     {
@@ -1118,7 +1118,7 @@ namespace ListExport
             }
             catch (Exception e)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText224(), new object[] { StringTable.ReadText225(), e.Message });
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText224(), new object[] { StringTable.ReadText225(), e.Message });
             }
             try
             {
@@ -1139,7 +1139,7 @@ namespace ListExport
             }
             catch (Exception e)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText224(), e.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText224(), e.Message);
             }
             // A Complete result is downgraded to Incomplete when any close error was counted in
             // MUwWw, including the error counted just above in this method, so this check must

@@ -170,7 +170,7 @@ namespace ListExport
             {
 			// Failures are logged and swallowed, so the caller cannot tell whether the item was
 			// recorded.
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2552(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2552(), ex.Message);
             }
         }
 
@@ -187,7 +187,7 @@ namespace ListExport
             }
             catch (System.Exception ex)
             {
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText2512(), StringTable.ReadText2522(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText2512(), StringTable.ReadText2522(), ex.Message);
             }
             finally
             {
@@ -286,7 +286,7 @@ namespace ListExport
             }
             catch (System.Exception ex)
             {
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2232(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2232(), ex.Message);
             }
         }
 
@@ -398,7 +398,7 @@ namespace ListExport
             }
             catch (System.Exception ex)
             {
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2222(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2222(), ex.Message);
             }
         }
 
@@ -488,13 +488,13 @@ namespace ListExport
                     }
                     catch (Exception ex)
                     {
-					Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2172(), ex.Message);
+					Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2172(), ex.Message);
                     }
                 }
             }
             catch (Exception ex)
             {
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2182(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2182(), ex.Message);
             }
         }
 
@@ -607,7 +607,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2162(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2162(), ex.Message);
             }
         }
 
@@ -706,7 +706,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2162(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2162(), ex.Message);
             }
         }
 
@@ -805,7 +805,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-			Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2162(), ex.Message);
+			Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText2162(), ex.Message);
             }
         }
 	}

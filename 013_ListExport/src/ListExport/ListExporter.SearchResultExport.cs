@@ -90,7 +90,7 @@ namespace ListExport
                                 this.pv.YkOpB = true;
                                 this.pv.du = StringTable.ReadText031();
                                 this.pv.SaveDataSetFile();
-                                LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.KSsPu });
+                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.KSsPu });
                             }
                             else
                             {
@@ -215,7 +215,7 @@ namespace ListExport
                     }
                     catch (Exception ex)
                     {
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText036(), ex.Message);
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText036(), ex.Message);
                     }
                     finally
                     {
@@ -342,7 +342,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText071(), StringTable.ReadText072(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText071(), StringTable.ReadText072(), ex.Message);
                 }
                 return tagName;
             }
@@ -390,7 +390,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
                 }
                 return node;
             }
@@ -434,7 +434,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
                 }
 
                 return beforeReplaceRulesString;
@@ -586,7 +586,7 @@ namespace ListExport
                             this.pk.ExportItemToFolder(this.pj, itemResult.Vr9RTZ(), 1, csomItem, false, this.NR0vx);
                         }
                         else
-                            LogProvider.eWkNW().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
+                            LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
                     }
                     catch (Exception ex)
                     {
@@ -594,7 +594,7 @@ namespace ListExport
                         this.pk.bWxRE = -11;
                         this.pk.du = StringTable.ReadText058();
                         this.pk.xmw2z = ex.Message;
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
                     }
                     finally
                     {
@@ -612,12 +612,12 @@ namespace ListExport
 
                     // Progress is logged once every 100 counts.
                     if (this.pk.VQ4KzZ % 100 == 0)
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.VQ4KzZ);
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.VQ4KzZ);
 
                 }
                 catch (Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText060(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText060(), ex.Message);
                 }
                 
             }
@@ -661,7 +661,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
                 }
 
                 return node;
@@ -698,7 +698,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
                 }
 
                 return beforeReplaceRulesString;
@@ -857,7 +857,7 @@ namespace ListExport
                             }
                         }
                         else
-                            LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), StringTable.ReadText041());
+                            LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), StringTable.ReadText041());
                     }
                     catch (Exception ex)
                     {
@@ -865,7 +865,7 @@ namespace ListExport
                         this.pq.bWxRE = -11;
                         this.pq.du = StringTable.ReadText042();
                         this.pq.xmw2z = ex.Message;
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
                     }
                     finally
                     {
@@ -881,7 +881,7 @@ namespace ListExport
                 }
                 catch (Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText043(), StringTable.ReadText044(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText043(), StringTable.ReadText044(), ex.Message);
                 }
                 
             }

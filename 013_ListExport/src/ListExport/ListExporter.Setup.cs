@@ -165,7 +165,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText290(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText290(), ex.Message);
             }
         }
         #endregion
@@ -225,7 +225,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText287(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText287(), ex.Message);
             }
         }
         #endregion

@@ -52,13 +52,13 @@ namespace ListExport
                     }
                     catch (Exception ex)
                     {
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.Щ(), ex.Message);
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.Щ(), ex.Message);
                     }
                 }
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.Ъ(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.Ъ(), ex.Message);
             }
         }
 
@@ -102,13 +102,13 @@ namespace ListExport
                                     }
                                     catch (Exception ex)
                                     {
-                                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.П(), ex.Message);
+                                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.П(), ex.Message);
                                     }
                                 }
                             }
                             catch (Exception ex)
                             {
-                                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.Р(), ex.Message);
+                                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.Р(), ex.Message);
                             }
                             break;
 
@@ -131,7 +131,7 @@ namespace ListExport
                                     }
                                     catch (Exception ex)
                                     {
-                                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.П(), ex.Message);
+                                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.П(), ex.Message);
                                     }
                                 }
                                 try
@@ -149,12 +149,12 @@ namespace ListExport
                                 }
                                 catch (Exception ex)
                                 {
-                                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.Т(), ex.Message);
+                                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.Т(), ex.Message);
                                 }
                             }
                             catch (Exception ex)
                             {
-                                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.Р(), ex.Message);
+                                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.Р(), ex.Message);
                             }
                             break;
 
@@ -193,7 +193,7 @@ namespace ListExport
                                                 }
                                                 catch (Exception ex)
                                                 {
-                                                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.П(), ex.Message);
+                                                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.П(), ex.Message);
                                                 }
                                             }
                                             if (!columnFound)
@@ -216,7 +216,7 @@ namespace ListExport
                                         }
                                         else
                                         {
-                                            Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.Р(), columnName, StringTable.Ц());
+                                            Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.Р(), columnName, StringTable.Ц());
                                         }
                                     }
                                     // The message is rebuilt from the whole list for each name, so
@@ -233,7 +233,7 @@ namespace ListExport
                                 }
                                 catch (Exception ex)
                                 {
-                                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.Р(), ex.Message);
+                                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.Р(), ex.Message);
                                 }
                             }
                             break;
@@ -242,7 +242,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.О(), StringTable.О(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.О(), StringTable.О(), ex.Message);
                 throw;
             }
         }

@@ -105,7 +105,7 @@ namespace ListExport
                             }
                             catch (Exception ex)
                             {
-                                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt11602Len36(), ex.Message);
+                                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt11602Len36(), ex.Message);
                             }
                             flag = true;
                         }
@@ -130,7 +130,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.γ(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.γ(), ex.Message);
             }
 
         }
@@ -161,7 +161,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ΰ(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ΰ(), ex.Message);
             }
             finally
             {
@@ -322,8 +322,8 @@ namespace ListExport
                     {
                         this.vf8GbZ = false;
                         this.qi.MetadataRemarks = ex.Message;
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);                      
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), str);
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);                      
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), str);
 
                     }
 
@@ -334,7 +334,7 @@ namespace ListExport
             {
                 this.vf8GbZ = false;
                 this.qi.MetadataRemarks = ex.Message;
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ή(), ex.Message);
             }
 
         }
@@ -364,13 +364,13 @@ namespace ListExport
                 {
                     this.qi.ActionResult = -0x227;
                     this.qi.MetadataRemarks = ex.Message;
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Μ(), ex.Message);
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Μ(), ex.Message);
                 }
                 catch (Exception ex)
                 {
                     this.qi.ActionResult = -0x227;
                     this.qi.MetadataRemarks = ex.Message;
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Μ(), ex.Message);
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Μ(), ex.Message);
                 }
             }
         }
@@ -404,13 +404,13 @@ namespace ListExport
             {
                 string fieldName = this.qh[index].Key;
                 this.qi.MetadataRemarks = exception.Message;
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Κ(), string.Format(StringTable.Λ(), fieldName, exception.Message));
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Κ(), string.Format(StringTable.Λ(), fieldName, exception.Message));
             }
             catch (Exception exception2)
             {
                 string str3 = this.qh[index].Key;
                 this.qi.MetadataRemarks = exception2.Message;
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Κ(), string.Format(StringTable.Λ(), str3, exception2.Message));
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Κ(), string.Format(StringTable.Λ(), str3, exception2.Message));
             }
             finally
             {
@@ -472,7 +472,7 @@ namespace ListExport
             {
                 this.qi.ActionResult = -0x227;
                 this.qi.MetadataRemarks = exception.Message;
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Ι(), exception.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Ι(), exception.Message);
             }
             finally
             {
@@ -503,7 +503,7 @@ namespace ListExport
                 this.vf8GbZ = false;
                 this.qi.MetadataRemarks = ex.Message;
                 this.connection = null;
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt42998Len16(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt42998Len16(), ex.Message);
             }
             return flag;
         }
@@ -524,7 +524,7 @@ namespace ListExport
                         this.vf8GbZ = false;
                         this.qi.MetadataRemarks =  StringTable.Ε();
 
-                        Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Ζ(), StringTable.Ε());
+                        Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.Ζ(), StringTable.Ε());
 
                     }
                     else
@@ -548,7 +548,7 @@ namespace ListExport
                 {
                     this.vf8GbZ = false;
                     this.qi.MetadataRemarks = ex.Message;
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt39664Len18(), ex.Message);
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt39664Len18(), ex.Message);
                     
                 }
             }
@@ -579,7 +579,7 @@ namespace ListExport
                 {
                     this.vf8GbZ = false;
                     this.qi.MetadataRemarks = StringTable.Β();
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt36796Len26(), ex.Message);
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt36796Len26(), ex.Message);
                 }
             }
             return flag;
@@ -627,7 +627,7 @@ namespace ListExport
             }
             catch (OleDbException ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt35372Len24(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt35372Len24(), ex.Message);
             }
            
             return flag;
@@ -674,7 +674,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt33574Len58(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt33574Len58(), ex.Message);
 
             }
             return flag;

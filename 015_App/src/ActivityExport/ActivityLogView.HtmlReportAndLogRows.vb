@@ -66,7 +66,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 End If
             End If
         Catch ex As Exception
-            Logging.LogProvider.eWkNW().WriteToLog(StringResources.coe(), StringResources.cqc(), ex.Message)
+            Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.cqc(), ex.Message)
         End Try
     End Sub
 #End Region
@@ -202,7 +202,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             End If
 
         Catch ex As Exception
-            Logging.LogProvider.eWkNW().WriteToLog(StringResources.coe(), StringResources.coo(), ex.Message)
+            Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.coo(), ex.Message)
         Finally
             If Not iCmd Is Nothing Then
                 iCmd = Nothing
@@ -262,7 +262,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                         End If
                         rowCount += 1
                     Catch ex As Exception
-                        Logging.LogProvider.eWkNW().WriteToLog(StringResources.coe(), StringResources.cof(), ex.Message)
+                        Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.cof(), ex.Message)
                     End Try
                 End While
             End If
@@ -283,7 +283,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 euMNK.DocumentText = activityFileHtml.ToString
             End If
         Catch ex As Exception
-            Logging.LogProvider.eWkNW().WriteToLog(StringResources.coe(), StringResources.cog(), ex.Message)
+            Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.cog(), ex.Message)
         Finally
             If Not (columnNames Is Nothing) Then
                 columnNames = Nothing
@@ -864,7 +864,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 End If
 
             Catch ex As Exception
-                Logging.LogProvider.eWkNW().WriteToLog(StringResources.cmj(), StringResources.cmk(), ex.Message)
+                Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.cmj(), StringResources.cmk(), ex.Message)
             End Try
             Return databaseName
         End Function

@@ -4,7 +4,7 @@ Namespace Logging
 
     ''' <summary>
     ''' The application's error log writer under the name that the list exporter's forms call
-    ''' (GetInstance, Instance, eWkNW, GetLogWriter, GetLogger, log, logger); each hands on to
+    ''' (GetInstance, Instance, GetErrorLogWriter, GetLogWriter, GetLogger, log, logger); each hands on to
     ''' Logging.LogManager. TRACE_ERROR is the label that the forms log their caught errors under.
     ''' </summary>
     Friend NotInheritable Class ErrorLogger
@@ -32,7 +32,7 @@ Namespace Logging
             Return LogManager.GetLogger()
         End Function
 
-        Public Shared Function eWkNW() As IErrorLogWriter
+        Public Shared Function GetErrorLogWriter() As IErrorLogWriter
             Return LogManager.GetLogger()
         End Function
 

@@ -1,5 +1,5 @@
 ' Logging.LogProvider: the list exporter's log entry point under the name that the search rule wizard's pages
-' call; it is 013's Diagnostics.LogProvider (GetInstance, eWkNW), handed on.
+' call; it is 013's Diagnostics.LogProvider (GetInstance, GetErrorLogWriter), handed on.
 Namespace Logging
 
     Friend NotInheritable Class LogProvider
@@ -11,8 +11,8 @@ Namespace Logging
             Return Diagnostics.LogProvider.GetInstance()
         End Function
 
-        Public Shared Function eWkNW() As Diagnostics.LogProvider
-            Return Diagnostics.LogProvider.eWkNW()
+        Public Shared Function GetErrorLogWriter() As Diagnostics.LogProvider
+            Return Diagnostics.LogProvider.GetErrorLogWriter()
         End Function
 
         ''' <summary>The same under the batch page's name.</summary>

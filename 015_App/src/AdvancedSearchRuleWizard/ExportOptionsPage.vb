@@ -60,7 +60,7 @@ Partial Friend Class ExportOptionsPage
 				Me.ExportMetadataOnlyOption.Checked = True
 			End If
 		Catch ex As Exception
-			Logging.LogProvider.eWkNW().WriteToLog(StringResources.bsp(), StringResources.Ћ(), ex.Message)
+			Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.bsp(), StringResources.Ћ(), ex.Message)
 		Finally
 			MyBase.Load ()
 
@@ -88,7 +88,7 @@ Partial Friend Class ExportOptionsPage
 			End If
 		Catch ex As Exception
 			' Failures are only logged; the base save and dirty flag still run.
-			Logging.LogProvider.eWkNW().WriteToLog(StringResources.bsp(), StringResources.Μ(), ex.Message)
+			Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.bsp(), StringResources.Μ(), ex.Message)
 		Finally
 			MyBase.Save ()
 

@@ -153,7 +153,7 @@ Public Class NewCategoryForm
             End If
         Catch ex As Exception
             ' Errors are logged and swallowed, so a failed draw does not close the dialog.
-            Logging.ErrorLogger.eWkNW().WriteToLog(StringTable.DecodeAt83862Len34(), StringTable.DecodeAt76492Len38(), ex.Message)
+            Logging.ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.DecodeAt83862Len34(), StringTable.DecodeAt76492Len38(), ex.Message)
         End Try
     End Sub
 
@@ -236,7 +236,7 @@ Public Class NewCategoryForm
                 End If
             End If
         Catch ex As Exception
-            Logging.ErrorLogger.eWkNW().WriteToLog(StringTable.DecodeAt83862Len34(), StringTable.DecodeAt28302Len62(), ex.Message)
+            Logging.ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.DecodeAt83862Len34(), StringTable.DecodeAt28302Len62(), ex.Message)
         End Try
     End Sub
 

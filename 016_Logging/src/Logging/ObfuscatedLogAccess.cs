@@ -8,7 +8,7 @@ namespace __na20a411797ef57c2117596ae
 	/// </summary>
 	public static class __n0f2a9dcd9667be9004505617
 	{
-		public static IErrorLogWriter eWkNW()
+		public static IErrorLogWriter GetErrorLogWriter()
 		{
 			return Logging.LogManager.GetLogger();
 		}

@@ -21,7 +21,7 @@ namespace Logging
             return LogManager.GetLogger();
         }
 
-        public static IErrorLogWriter eWkNW()
+        public static IErrorLogWriter GetErrorLogWriter()
         {
             return LogManager.GetLogger();
         }

@@ -86,7 +86,7 @@ namespace Pelvera.XPlica.Exporting.SOM
             catch (Exception ex)
             {
                 _verified = false;
-                global::Logging.ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЮ(), _webName, ex.Message);
+                global::Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЮ(), _webName, ex.Message);
             }
         }
 

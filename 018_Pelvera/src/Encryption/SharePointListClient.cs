@@ -170,7 +170,7 @@ namespace Encryption
 					// isConnect.
 					if (ats.__n6da22fd2cb386e0adfba0668() == default(Pelvera.SharePoint.Remoting.SharePointType))
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ώ(), Strings.ªб());
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ώ(), Strings.ªб());
 						PingEndpoint();
 					}
 
@@ -219,7 +219,7 @@ namespace Encryption
 			catch (Exception ex)
 			{
 				successfulWebServiceCall = false;
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªа(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªа(), ex.Message);
 			}
 			finally
 			{
@@ -269,7 +269,7 @@ namespace Encryption
 			catch (Exception ex)
 			{
 				webService12Grant = false;
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЮ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЮ(), ex.Message);
 			}
 		}
 
@@ -304,7 +304,7 @@ namespace Encryption
 			catch (Exception ex)
 			{
 				webService14Grant = false;
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЫ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЫ(), ex.Message);
 			}
 		}
 
@@ -339,7 +339,7 @@ namespace Encryption
 			catch (Exception ex)
 			{
 				webService15Grant = false;
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªШ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªШ(), ex.Message);
 			}
 		}
 
@@ -399,12 +399,12 @@ namespace Encryption
 				{
 					metaUpdaterService15.CaptureDocumentSetVersion(docSetGuid, relativeUrl, majorVersion, comment);
 					string comments = (majorVersion ? Strings.ªФ() : Strings.ªУ());
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЧ(), new object[] { relativeUrl, comments });
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЧ(), new object[] { relativeUrl, comments });
 				}
 				catch (Exception ex)
 				{
 					resultStatus = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЧ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЧ(), ex.Message);
 				}
 			}
 			else if (atr.RxXYXZ() == 14 && atm != null)
@@ -413,12 +413,12 @@ namespace Encryption
 				{
 					atm.CaptureDocumentSetVersion(docSetGuid, relativeUrl, majorVersion, comment);
 					string comments = (majorVersion ? Strings.ªФ() : Strings.ªУ());
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЧ(), new object[] { relativeUrl, comments });
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЧ(), new object[] { relativeUrl, comments });
 				}
 				catch (Exception ex)
 				{
 					resultStatus = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЧ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЧ(), ex.Message);
 				}
 			}
 		}
@@ -448,14 +448,14 @@ namespace Encryption
 			{
 				// A thrown exception is logged and its message kept, so the result below is
 				// false.
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ί(), exception.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ί(), exception.Message);
 				ex = exception.Message;
 			}
 
 			// The service reports failure by returning a non-empty message instead of throwing.
 			if (ex != null && ex != string.Empty)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªТ(), ex);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªТ(), ex);
 			}
 			else
 				success = true;
@@ -483,14 +483,14 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªР(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªР(), ex.Message);
 				// The exception text is copied into status, so a thrown error also makes the
 				// method return false.
 				status = ex.Message;
 			}
 
 			if (status != null && status != string.Empty)
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªС(), status);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªС(), status);
 			else
 				result = true;
 			return result;
@@ -516,11 +516,11 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªО(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªО(), ex.Message);
 			}
 
 			if (resultSet != null && resultSet != string.Empty)
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªП(), resultSet);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªП(), resultSet);
 
 			return result;
 		}
@@ -546,11 +546,11 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ά(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ά(), ex.Message);
 			}
 
 			if (resultSet != null && resultSet != string.Empty)
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªН(), resultSet);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªН(), resultSet);
 
 			return result;
 		}
@@ -610,7 +610,7 @@ namespace Encryption
 						}
 						catch (Exception queryException)
 						{
-							ExportLogger.eWkNW().WriteToLog(Strings.ªЎ(), Strings.ªМ(), queryException.Message);
+							ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªЎ(), Strings.ªМ(), queryException.Message);
 							tempDetail.ViewQuery = temp;
 						}
 
@@ -632,7 +632,7 @@ namespace Encryption
 					catch (Exception ex)
 					{
 						viewResult = ex.Message;
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.λ(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.λ(), new object[] { Strings.ªВ(), ex.Message });
 					}
 					finally
 					{
@@ -643,7 +643,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					viewResult = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.λ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.λ(), ex.Message);
 				}
 			}
 			return guidView;
@@ -701,7 +701,7 @@ namespace Encryption
 					catch (Exception ex)
 					{
 						viewResult = ex.Message;
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.κ(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.κ(), new object[] { Strings.ªВ(), ex.Message });
 					}
 					finally
 					{
@@ -711,7 +711,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					viewResult = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.κ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.κ(), ex.Message);
 				}
 			}
 		}
@@ -744,7 +744,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªК(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªК(), ex.Message);
 				}
 			}
 		}
@@ -775,7 +775,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЙ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЙ(), ex.Message);
 				}
 			}
 		}
@@ -806,7 +806,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªИ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªИ(), ex.Message);
 				}
 			}
 		}
@@ -845,7 +845,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЗ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЗ(), ex.Message);
 				}
 			}
 		}
@@ -873,13 +873,13 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ω(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ω(), ex.Message);
 				webServiceExceptionMessage = ex.Message;
 			}
 
 			if (webServiceExceptionMessage != null && webServiceExceptionMessage != string.Empty)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЖ(), webServiceExceptionMessage);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЖ(), webServiceExceptionMessage);
 			}
 			else
 				result = true;
@@ -914,17 +914,17 @@ namespace Encryption
 						}
 						else
 						{
-							ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªД(), Strings.ªЕ());
+							ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªД(), Strings.ªЕ());
 						}
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªД(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªД(), new object[] { Strings.ªВ(), ex.Message });
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªД(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªД(), ex.Message);
 				}
 			}
 		}
@@ -951,12 +951,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªГ(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªГ(), new object[] { Strings.ªВ(), ex.Message });
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªГ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªГ(), ex.Message);
 				}
 			}
 		}
@@ -989,13 +989,13 @@ namespace Encryption
 					catch (Exception ex)
 					{
 						result = false;
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ό(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ό(), new object[] { Strings.ªВ(), ex.Message });
 					}
 				}
 				catch (Exception ex)
 				{
 					result = false;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ό(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ό(), ex.Message);
 				}
 			}
 			return result;
@@ -1024,12 +1024,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªГ(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªГ(), new object[] { Strings.ªВ(), ex.Message });
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªГ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªГ(), ex.Message);
 				}
 			}
 		}
@@ -1063,12 +1063,12 @@ namespace Encryption
 					catch (Exception ex)
 					{
 						result = ex.Message;
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ψ(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ψ(), new object[] { Strings.ªВ(), ex.Message });
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ψ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ψ(), ex.Message);
 				}
 			}
 			return result;
@@ -1099,12 +1099,12 @@ namespace Encryption
 					catch (Exception ex)
 					{
 						result = ex.Message;
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.χ(), new object[] { Strings.ªВ(), ex.Message });
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.χ(), new object[] { Strings.ªВ(), ex.Message });
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.χ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.χ(), ex.Message);
 				}
 			}
 			return result;
@@ -1133,7 +1133,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.cft(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.cft(), ex.Message);
 				}
 			}
 			return tempGlobalAudiences;
@@ -1159,7 +1159,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.υ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.υ(), ex.Message);
 				}
 			}
 			return result;
@@ -1181,12 +1181,12 @@ namespace Encryption
 
 				if (!string.IsNullOrEmpty(resultSet))
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªБ(), resultSet);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªБ(), resultSet);
 				}
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.γ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.γ(), ex.Message);
 			}
 			return result;
 		}
@@ -1209,7 +1209,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.β(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.β(), ex.Message);
 			}
 			return result;
 		}
@@ -1228,7 +1228,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ν(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ν(), ex.Message);
 			}
 			return result;
 		}
@@ -1247,7 +1247,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.μ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.μ(), ex.Message);
 			}
 			return result;
 		}
@@ -1277,12 +1277,12 @@ namespace Encryption
 					catch (Exception e)
 					{
 						resultSet = e.Message;
-						ExportLogger.eWkNW().WriteToLog(Strings.ªЎ(), Strings.Σ(), e.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªЎ(), Strings.Σ(), e.Message);
 					}
 				}
 				catch (Exception e)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªЎ(), Strings.Σ(), e.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªЎ(), Strings.Σ(), e.Message);
 				}
 			}
 			return result;
@@ -1311,12 +1311,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªА(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªА(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªА(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªА(), ex.Message);
 				}
 			}
 			return result;
@@ -1344,12 +1344,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ψ(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ψ(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ψ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ψ(), ex.Message);
 				}
 			}
 			return result;
@@ -1367,11 +1367,11 @@ namespace Encryption
 			{
 				// When the call throws, temp is logged next to the exception message.
 				result = atl.GetHostName(out temp);
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ρ(), result);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ρ(), result);
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ρ(), new object[] { ex.Message, temp });
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ρ(), new object[] { ex.Message, temp });
 			}
 			return result;
 		}
@@ -1401,12 +1401,12 @@ namespace Encryption
 						// A client-side exception is wrapped as a one-element result array, so
 						// callers read both kinds of failure the same way.
 						resultSet = new string[] { ex.Message };
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Φ(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Φ(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Φ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Φ(), ex.Message);
 				}
 			}
 			return result;
@@ -1433,12 +1433,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЏ(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЏ(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЏ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЏ(), ex.Message);
 				}
 			}
 			return result;
@@ -1465,12 +1465,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Χ(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Χ(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Χ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Χ(), ex.Message);
 				}
 			}
 			return result;
@@ -1490,7 +1490,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ω(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ω(), ex.Message);
 			}
 			return result;
 		}
@@ -1508,7 +1508,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.α(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.α(), ex.Message);
 			}
 			return result;
 		}
@@ -1531,7 +1531,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.bos(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.bos(), ex.Message);
 			}
 			return result;
 		}
@@ -1549,7 +1549,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ϋ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ϋ(), ex.Message);
 			}
 			return result;
 		}
@@ -1568,7 +1568,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ϊ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ϊ(), ex.Message);
 			}
 			return result;
 		}
@@ -1599,13 +1599,13 @@ namespace Encryption
 					catch (Exception ex)
 					{
 						resultSet = ex.Message;
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Π(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Π(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
 					resultSet = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Π(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Π(), ex.Message);
 				}
 			}
 			return result;
@@ -1628,7 +1628,7 @@ namespace Encryption
 			catch (Exception ex)
 			{
 				resultSet = ex.Message;
-				ExportLogger.eWkNW().WriteToLog(Strings.ªЎ(), Strings.Τ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªЎ(), Strings.Τ(), ex.Message);
 			}
 			return result;
 		}
@@ -1646,7 +1646,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ғ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ғ(), ex.Message);
 			}
 
 			return result;
@@ -1664,12 +1664,12 @@ namespace Encryption
 
 				if (!string.IsNullOrEmpty(resultSet))
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЋ(), resultSet);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЋ(), resultSet);
 				}
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЌ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЌ(), ex.Message);
 			}
 		}
 
@@ -1715,13 +1715,13 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЊ(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЊ(), ex.Message);
 					}
 				}
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Қ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Қ(), ex.Message);
 			}
 			return versionsTable;
 		}
@@ -1748,12 +1748,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЈ(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЈ(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЈ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЈ(), ex.Message);
 				}
 			}
 
@@ -1781,7 +1781,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					result = string.Empty;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.њ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.њ(), ex.Message);
 				}
 			}
 			return result;
@@ -1809,12 +1809,12 @@ namespace Encryption
 					}
 					catch (Exception ex)
 					{
-						ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЇ(), ex.Message);
+						ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЇ(), ex.Message);
 					}
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЇ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЇ(), ex.Message);
 				}
 			}
 
@@ -1841,7 +1841,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªІ(), new object[] { termSetName, label, ex.Message });
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªІ(), new object[] { termSetName, label, ex.Message });
 				}
 			}
 			return result;
@@ -1868,7 +1868,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ґ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ґ(), ex.Message);
 				}
 			}
 			return result;
@@ -1894,7 +1894,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.џ(), new object[] { termName, termSetName, ex.Message });
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.џ(), new object[] { termName, termSetName, ex.Message });
 				}
 			}
 			return result;
@@ -1931,7 +1931,7 @@ namespace Encryption
 					// resultStatus is written only on failure and keeps its incoming value on
 					// success.
 					resultStatus = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ў(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ў(), ex.Message);
 				}
 			}
 			return result;
@@ -1960,7 +1960,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					result = string.Empty;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.њ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.њ(), ex.Message);
 				}
 			}
 			return result;
@@ -1993,7 +1993,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					resultSet = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ς(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ς(), ex.Message);
 				}
 			}
 
@@ -2020,7 +2020,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					resultSet = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ς(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ς(), ex.Message);
 				}
 			}
 
@@ -2053,7 +2053,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					resultSet = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЅ(), new object[] { targetLobEntityNamespace, targetLobEntityInstanceName, targetLobEntityPropertyName, ex.Message });
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЅ(), new object[] { targetLobEntityNamespace, targetLobEntityInstanceName, targetLobEntityPropertyName, ex.Message });
 				}
 			}
 
@@ -2081,7 +2081,7 @@ namespace Encryption
 				catch (Exception ex)
 				{
 					resultSet = ex.Message;
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ς(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ς(), ex.Message);
 				}
 			}
 
@@ -2112,7 +2112,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ρ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ρ(), ex.Message);
 			}
 			return result;
 		}
@@ -2132,7 +2132,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ρ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ρ(), ex.Message);
 				}
 			}
 			return result;
@@ -2153,7 +2153,7 @@ namespace Encryption
 				}
 				catch (Exception ex)
 				{
-					ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ρ(), ex.Message);
+					ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ρ(), ex.Message);
 				}
 			}
 			return result;
@@ -2185,7 +2185,7 @@ namespace Encryption
 			{
 				// A failure here tells the caller to stop asking for further role assignments.
 				stopFurtherRoleAssignment = true;
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЄ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЄ(), ex.Message);
 			}
 			return result;
 		}
@@ -2212,7 +2212,7 @@ namespace Encryption
 			catch (Exception ex)
 			{
 				stopFurtherRoleAssignment = true;
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЃ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЃ(), ex.Message);
 			}
 			return result;
 		}
@@ -2239,7 +2239,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.Ё(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.Ё(), ex.Message);
 			}
 			return result;
 		}
@@ -2268,7 +2268,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЂ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЂ(), ex.Message);
 			}
 			return result;
 		}
@@ -2296,7 +2296,7 @@ namespace Encryption
 			}
 			catch (Exception ex)
 			{
-				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ªЁ(), ex.Message);
+				ExportLogger.GetErrorLogWriter().WriteToLog(Strings.ªώ(), Strings.ªЁ(), ex.Message);
 			}
 			return result;
 		}

@@ -49,7 +49,7 @@ namespace SheetReading {
 				isError = true;
 			} catch(System.Exception exp) {
 				strMessage = strMessage + App.Migration.Strings.bcq() + exp.Message;
-				Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҗ(), exp.Message);
+				Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҗ(), exp.Message);
 			}
 			if(!isError) {
 				fieldContent.ContentTable = null;
@@ -83,7 +83,7 @@ namespace SheetReading {
 					}
 					fieldContent.ContentTable = SheetReaders.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, fieldContent.SheetName, startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
-					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
+					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 					isError = true;
 				}
 			} else {
@@ -91,7 +91,7 @@ namespace SheetReading {
 					string fileNameTemp = fieldContent.FileName;
                     fieldContent.ContentTable = SheetReaders.TableFileReader.XufqjZ(fileNameTemp, reader.__n7ad174279e48c03a8958ff8e(), startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
-					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
+					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
 					isError = true;
 				}
 			}
@@ -119,7 +119,7 @@ namespace SheetReading {
 					try {
 						fieldContent.ContentTable = fieldContent.OpenXMLReader.__na6ef1e51e6f1236497c60285(1);
 					} catch(System.Exception exp) {
-						Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
+						Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 						isError = true;
 					}
 				} else {
@@ -127,7 +127,7 @@ namespace SheetReading {
 						string fileNameTemp = fieldContent.FileName;
 						fieldContent.ContentTable = fieldContent.Reader.XufqjZ(fileNameTemp,reader.__n7ad174279e48c03a8958ff8e(), 0, ref strMessage);
 					} catch(System.Exception exp) {
-						Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
+						Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
 						isError = true;
 					}
 				}
@@ -164,14 +164,14 @@ namespace SheetReading {
 				try {
                     count = SheetReaders.WorkbookReader.__nca44371d43233502944d7ab6(fieldContent.FileName, fieldContent.SheetName, ref strMessage);
 				} catch(System.Exception exp) {
-					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
+					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 					isError = true;
 				}
 			} else {
 				try {
 					count = SheetReaders.TableFileReader.__n8810e84ff28171d30e6db192(fieldContent.FileName, ref strMessage);
 				} catch(System.Exception exp) {
-					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªғ(), exp.Message);
+					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªғ(), exp.Message);
 					isError = true;
 				}
 			}

@@ -265,7 +265,7 @@ namespace SheetReading {
 					fs.Close();
 				}
 			} catch(System.Exception exp) {
-				Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªў(), App.Migration.Strings.ªџ(), exp.Message);
+				Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªў(), App.Migration.Strings.ªџ(), exp.Message);
 			}
 		}
 		
@@ -351,7 +351,7 @@ namespace SheetReading {
 			} catch(System.Exception exp) {
 				isError = true;
 				strError = exp.Message;
-				Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªы(), App.Migration.Strings.ªь(), exp.Message);
+				Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªы(), App.Migration.Strings.ªь(), exp.Message);
 			} finally {
 				// The connection is closed on every path, success or failure.
 				this.CloseConnection();
@@ -406,7 +406,7 @@ namespace SheetReading {
 			} catch(System.Exception exp) {
 				isError = true;
 				strError = exp.Message;
-				Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªы(), App.Migration.Strings.ªь(), exp.Message);
+				Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªы(), App.Migration.Strings.ªь(), exp.Message);
 			}
 			if(isError) {
 				contentTable = null;

@@ -118,7 +118,7 @@ namespace SheetReading {
 					textWriter = new System.Xml.XmlTextWriter(filePath, System.Text.Encoding.Unicode);
 					dataSet.WriteXml(textWriter);
 				} catch(System.Exception exp) {
-					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªҮ(), App.Migration.Strings.ªџ(), exp.Message);
+					Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªҮ(), App.Migration.Strings.ªџ(), exp.Message);
 				} finally {
 					if(textWriter != null) {
 						textWriter.Flush();
@@ -127,7 +127,7 @@ namespace SheetReading {
 					}
 				}
 			} catch(System.Exception exp) {
-				Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªў(), App.Migration.Strings.ªџ(), exp.Message);
+				Logging.ExportLogger.GetErrorLogWriter().WriteToLog(App.Migration.Strings.ªў(), App.Migration.Strings.ªџ(), exp.Message);
 			}
 		}
 		

@@ -224,7 +224,7 @@ namespace a
             catch (Exception ex)
             {
                 result = false;
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.cat(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.cat(), ex.Message);
             }
 
             return result;
@@ -306,7 +306,7 @@ namespace a
             catch (Exception ex)
             {
                 result = false;
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chh(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chh(), ex.Message);
             }
 
             return result;
@@ -329,7 +329,7 @@ namespace a
             }
             catch (Exception ex)
             {
-                PelveraLog.Log.eWkNW().WriteToLog(bo.axb(), bo.chg(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.axb(), bo.chg(), ex.Message);
             }
         }
 
@@ -398,7 +398,7 @@ namespace a
                                 }
                                 catch (Exception ex)
                                 {
-                                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
+                                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
                                 }
                             }
                         }
@@ -433,7 +433,7 @@ namespace a
                                 }
                                 catch (Exception ex)
                                 {
-                                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chf(), ex.Message);
+                                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chf(), ex.Message);
                                 }
                             }
                         }
@@ -442,7 +442,7 @@ namespace a
             }
             catch (Exception ex)
             {
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
             }
         }
 
@@ -485,14 +485,14 @@ namespace a
                         }
                         catch (Exception ex)
                         {
-                            PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chc(), ex.Message);
+                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chc(), ex.Message);
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chd(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chd(), ex.Message);
             }
         }
 
@@ -666,7 +666,7 @@ namespace a
                                         catch (Exception ex)
                                         {
                                             report = true;
-                                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgv(), ex.Message);
+                                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgv(), ex.Message);
                                         }
                                         finally
                                         {
@@ -756,7 +756,7 @@ namespace a
                                     catch (Exception ex)
                                     {
                                         report = true;
-                                        PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgw(), ex.Message);
+                                        PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgw(), ex.Message);
                                     }
                                 }
                             }
@@ -769,7 +769,7 @@ namespace a
                             xmw2z = ex.Message;
                             ew = bo.asd();
 
-                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
+                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
                         }
                     }
                     else
@@ -808,7 +808,7 @@ namespace a
                 xmw2z = ex.Message;
                 ew = bo.asd();
 
-                PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
             }
             finally
             {
@@ -845,7 +845,7 @@ namespace a
                 eaBt();
 
                 if (gu)
-                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.cgx(), new object[] { sourceFile.AbsoluteUrl, bo.cgz() });
+                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.cgx(), new object[] { sourceFile.AbsoluteUrl, bo.cgz() });
             }
         }
 
@@ -987,7 +987,7 @@ namespace a
                                         catch (Exception ex)
                                         {
                                             report = true;
-                                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgh(), ex.Message);
+                                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgh(), ex.Message);
                                         }
                                         finally
                                         {
@@ -1064,7 +1064,7 @@ namespace a
                                     catch (Exception ex)
                                     {
                                         report = true;
-                                        PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgi(), ex.Message);
+                                        PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgi(), ex.Message);
                                     }
                                 }
                             }
@@ -1077,7 +1077,7 @@ namespace a
                             xmw2z = ex.Message;
                             ew = bo.asd();
 
-                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
+                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
                         }
                     }
                     else
@@ -1110,7 +1110,7 @@ namespace a
                 xmw2z = ex.Message;
                 ew = bo.ә();
 
-                PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
             }
             finally
             {
@@ -1140,7 +1140,7 @@ namespace a
                 eaBt();
 
                 if (gu)
-                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.cgj(), new object[] { sourceItem.AbsoluteUrl, bo.cgl() });
+                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.cgj(), new object[] { sourceItem.AbsoluteUrl, bo.cgl() });
 
                 if (jw != null)
                 {

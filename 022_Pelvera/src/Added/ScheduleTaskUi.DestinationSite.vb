@@ -14,7 +14,7 @@
 '   032 list and web that the page's remote list wraps;
 ' - c.BrowseDialog: the site browser (a plain form: the connected web's lists, the chosen list's fields; OK sets the
 '   task's target library); c.CredentialsDialog: 032's CredentialDialog with the save-password choice;
-' - AppHost.WindowRedrawLock = 027's Contracts.GridHelper; Logging.LogHost.eWkNW = the error log writer;
+' - AppHost.WindowRedrawLock = 027's Contracts.GridHelper; Logging.LogHost.GetErrorLogWriter = the error log writer;
 ' - string tables ExportTaskViews.ap and MessageText's members: placeholders (their own names).
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting
@@ -397,7 +397,7 @@ Namespace Logging
 
     Partial Public NotInheritable Class LogHost
         ''' <summary>Logger under the name that ScheduleTaskUi/DestinationSitePage writes to.</summary>
-        Public Shared ReadOnly Property eWkNW() As IErrorLogWriter
+        Public Shared ReadOnly Property GetErrorLogWriter() As IErrorLogWriter
             Get
                 Return Logger
             End Get

@@ -391,7 +391,7 @@ Partial Public Class ExportTaskPage
             End If
         Catch ex As Exception
             browser.DocumentText = MessageText.cqm() & ex.Message & MessageText.chv()
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
         Finally
             If resourceStream IsNot Nothing Then
                 resourceStream.Close()
@@ -427,7 +427,7 @@ Partial Public Class ExportTaskPage
                     taskData.BWhso().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
-                LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
+                LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
                 ' A read error is shown as a bold row, and the method goes on with whatever was
                 ' loaded. If the result file was read before the error, hasResult is already True.
                 writer.BPB1nZ(New Object() {ex.Message}, True)
@@ -513,7 +513,7 @@ Partial Public Class ExportTaskPage
                                 createdFiles += stat.FilesCreated
                                 deletedFiles += stat.FilesDeleted
                             Catch ex As Exception
-                                LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cpl(), New Object() {MessageText.cpm(), ex.Message})
+                                LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), New Object() {MessageText.cpm(), ex.Message})
                             End Try
                         Next
 
@@ -596,7 +596,7 @@ Partial Public Class ExportTaskPage
                                 deletedFiles += stat.FilesDeleted
                                 deletedFolders += stat.FoldersDeleted
                             Catch ex As Exception
-                                LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cpx(), New Object() {MessageText.cpm(), ex.Message})
+                                LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpx(), New Object() {MessageText.cpm(), ex.Message})
                             End Try
                         Next
 
@@ -659,7 +659,7 @@ Partial Public Class ExportTaskPage
             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
         Finally
             taskData = Nothing
             ' EndLoad runs even after a failure.
@@ -691,7 +691,7 @@ Partial Public Class ExportTaskPage
                     taskData.BWhso().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
-                LogHost.eWkNW().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
+                LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
                 writer.BPB1nZ(New Object() {ex.Message}, True)
             End Try
 
@@ -803,7 +803,7 @@ Partial Public Class ExportTaskPage
                                         End Select
                                         writer.BPB1nZ(New Object() {String.Empty, externalType.Name, existsText, typeText}, False)
                                     Catch ex As Exception
-                                        LogHost.eWkNW().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
+                                        LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
                                     End Try
 
                                 Next
@@ -835,7 +835,7 @@ Partial Public Class ExportTaskPage
                                             writer.BPB1nZ(New Object() {String.Empty, field.SourceColumnName & MessageText.cmv() & field.SourceColumnType & MessageText.cmx(), field.Exists}, False)
                                         End If
                                     Catch ex As Exception
-                                        LogHost.eWkNW().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
+                                        LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
                                     End Try
 
                                 Next
@@ -853,7 +853,7 @@ Partial Public Class ExportTaskPage
             writer.__nac672c9be6d279a621678234()
             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
         Finally
             taskData = Nothing
             writer.__n901ca62d59c7baf772328630()
@@ -958,7 +958,7 @@ Partial Public Class ExportTaskPage
             isReady = True
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cnf(), ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cnf(), ex.Message})
         Finally
             ' Only the commands are disposed here. The reader and connection stay open for the
             ' second block and are closed in its Finally.
@@ -1012,7 +1012,7 @@ Partial Public Class ExportTaskPage
                             ' A failing batch stops every later batch. The Finally below still
                             ' commits the rows added before the failure.
                             isReady = False
-                            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cok(), ex.Message})
+                            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cok(), ex.Message})
                             MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.__nac672c9be6d279a621678234()
@@ -1050,7 +1050,7 @@ Partial Public Class ExportTaskPage
             writer.__n901ca62d59c7baf772328630()
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.con(), MessageText.cnh(), ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.con(), MessageText.cnh(), ex.Message})
         Finally
             ' Releases the redraw lock even when loading stopped part way.
             WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
@@ -1124,7 +1124,7 @@ Partial Public Class ExportTaskPage
             isReady = True
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnf(), ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnf(), ex.Message})
         Finally
             If Not (countCommand Is Nothing) Then
                 countCommand.Dispose()
@@ -1165,7 +1165,7 @@ Partial Public Class ExportTaskPage
                             End While
                         Catch ex As Exception
                             isReady = False
-                            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
+                            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
                             MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.__nac672c9be6d279a621678234()
@@ -1192,7 +1192,7 @@ Partial Public Class ExportTaskPage
             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.clk(), 100)
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
         Finally
             ' EndLoad runs before the reader is closed, even when loading failed.
             writer.__n901ca62d59c7baf772328630()
@@ -1246,7 +1246,7 @@ Partial Public Class ExportTaskPage
             isReady = True
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnf(), ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnf(), ex.Message})
         Finally
             If Not (countCommand Is Nothing) Then
                 countCommand.Dispose()
@@ -1285,7 +1285,7 @@ Partial Public Class ExportTaskPage
                         End While
                     Catch ex As Exception
                         isReady = False
-                        LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
+                        LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
                         MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         writer.__nac672c9be6d279a621678234()
@@ -1297,7 +1297,7 @@ Partial Public Class ExportTaskPage
             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cnj(), 100)
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
         Finally
             writer.__n901ca62d59c7baf772328630()
             If Not (reader Is Nothing) Then
@@ -1335,7 +1335,7 @@ Partial Public Class ExportTaskPage
                     taskData.BWhso().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
-                LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.clt(), ex.Message)
+                LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.clt(), ex.Message)
                 writer.BPB1nZ(New Object() {ex.Message}, True)
             End Try
 
@@ -1453,7 +1453,7 @@ Partial Public Class ExportTaskPage
             writer.__nac672c9be6d279a621678234()
             __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
         Finally
             taskData = Nothing
             writer.__n901ca62d59c7baf772328630()
@@ -1490,7 +1490,7 @@ Partial Public Class ExportTaskPage
 
             End If
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.clq(), ex.Message)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.clq(), ex.Message)
         End Try
 
     End Sub
@@ -1519,7 +1519,7 @@ Partial Public Class ExportTaskPage
 
             End If
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.clp(), ex.Message)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.clp(), ex.Message)
         End Try
 
     End Sub
@@ -1739,7 +1739,7 @@ Partial Public Class ExportTaskPage
                 End If
             End If
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.cli(), MessageText.clj(), ex.Message)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.cli(), MessageText.clj(), ex.Message)
         Finally
             settings = Nothing
         End Try
@@ -1822,7 +1822,7 @@ Partial Public Class ExportTaskPage
         Catch ex As Exception
             ' A failure skips every sheet after it; the error is logged and shown in a message
             ' box.
-            LogHost.eWkNW().WriteToLog(MessageText.cio(), MessageText.ckp(), New Object() {MessageText.ckq(), ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckp(), New Object() {MessageText.ckq(), ex.Message})
             MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckr(), MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If Not (command Is Nothing) Then
@@ -1875,7 +1875,7 @@ Partial Public Class ExportTaskPage
             succeeded = True
 
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.cio(), MessageText.ckf(), New Object() {sqlCommand, ex.Message})
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckf(), New Object() {sqlCommand, ex.Message})
             MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckg(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             succeeded = False
         Finally
@@ -1966,7 +1966,7 @@ Partial Public Class ExportTaskPage
                 End If
             End If
         Catch ex As Exception
-            LogHost.eWkNW().WriteToLog(MessageText.ckc(), MessageText.ckd(), ex.Message)
+            LogHost.GetErrorLogWriter().WriteToLog(MessageText.ckc(), MessageText.ckd(), ex.Message)
         End Try
 
     End Sub
@@ -2420,7 +2420,7 @@ Partial Public Class ExportTaskPage
                     name = ""
                 End If
             Catch ex As Exception
-                LogHost.eWkNW().WriteToLog(MessageText.cio(), MessageText.cip(), ex.Message)
+                LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.cip(), ex.Message)
             End Try
             Return name
         End Function
@@ -2601,7 +2601,7 @@ Partial Public Class ExportTaskPage
                     name = ""
                 End If
             Catch ex As Exception
-                LogHost.eWkNW().WriteToLog(MessageText.cio(), MessageText.cip(), ex.Message)
+                LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.cip(), ex.Message)
             End Try
             Return name
         End Function

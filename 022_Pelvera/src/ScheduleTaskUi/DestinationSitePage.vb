@@ -204,13 +204,13 @@ Public Class DestinationSitePage
                     End If
                 End If
             Catch ex As Exception
-                Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bbl, ex.Message)
+                Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bbl, ex.Message)
             Finally
                 Cursor.Current = Cursors.Default
                 MyBase.Load()
             End Try
         Catch ex As Exception
-            Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bbl, ex.Message)
+            Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bbl, ex.Message)
         Finally
             MyBase.Load()
             Me.IsDirty = True
@@ -318,7 +318,7 @@ Public Class DestinationSitePage
             Else
                 Me.UrlTextBox.Tag = ""
                 Me.__n74a2824bde629e3a1bc280b5(Me.UrlTextBox, Me.connectError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Logging.LogHost.eWkNW.WriteToLog(MessageText.bwl, MessageText.bwm, New Object() {Me.UrlTextBox.Text, Me.connectError})
+                Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bwl, MessageText.bwm, New Object() {Me.UrlTextBox.Text, Me.connectError})
             End If
             Cursor.Current = Cursors.Default
             ' True only when the Tag was set from the site URL above.
@@ -329,7 +329,7 @@ Public Class DestinationSitePage
             Me.isConnected = connected
             Return connected
         Catch ex As Exception
-            Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bwn, ex.Message)
+            Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bwn, ex.Message)
             Return False
         End Try
     End Function
@@ -613,7 +613,7 @@ Public Class DestinationSitePage
                 Me.browseDialog.dxz.Text = MessageText.bwe
             End If
         Catch ex As Exception
-            Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bwf, ex.Message)
+            Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bwf, ex.Message)
         End Try
 
     End Sub
@@ -623,7 +623,7 @@ Public Class DestinationSitePage
             urlEdit = urlEdit.Trim
             urlEdit = urlEdit.TrimEnd("\"c, "/"c)
         Catch ex As Exception
-            Logging.LogHost.eWkNW.WriteToLog(MessageText.bwb, MessageText.bwc, (ex.Message + MessageText.bwd))
+            Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bwb, MessageText.bwc, (ex.Message + MessageText.bwd))
         End Try
     End Sub
 
@@ -712,7 +712,7 @@ Public Class DestinationSitePage
             End If
             ruleEditor.ShowDialog()
         Catch ex As Exception
-            Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bvu, ex.Message)
+            Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bvu, ex.Message)
         Finally
             If wizardState IsNot Nothing Then wizardState = Nothing
             If ruleEditor IsNot Nothing Then ruleEditor = Nothing
@@ -736,7 +736,7 @@ Public Class DestinationSitePage
                 End If
             Catch innerEx As Exception
                 message = innerEx.Message
-                Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bvs, (message + MessageText.bvt))
+                Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bvs, (message + MessageText.bvt))
                 Return
             End Try
 
@@ -745,7 +745,7 @@ Public Class DestinationSitePage
             End If
 
         Catch ex As Exception
-            Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bvs, ex.Message)
+            Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bvs, ex.Message)
         Finally
             If wizardState IsNot Nothing Then wizardState = Nothing
             If detailsDialog IsNot Nothing Then detailsDialog = Nothing
@@ -796,7 +796,7 @@ Public Class DestinationSitePage
             End If
         Catch ex As Exception
             result = False
-            Logging.LogHost.eWkNW.WriteToLog(MessageText.bvq, MessageText.bvr, ex.Message)
+            Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bvr, ex.Message)
         Finally
             credentialsDialog = Nothing
         End Try

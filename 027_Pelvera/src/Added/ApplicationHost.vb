@@ -31,7 +31,7 @@ Namespace LoggerProvider
         End Sub
 
         ''' <summary>The program's error log.</summary>
-        Public Shared Function eWkNW() As Pelvera.Windows.Application.Logging.IErrorLogWriter
+        Public Shared Function GetErrorLogWriter() As Pelvera.Windows.Application.Logging.IErrorLogWriter
             Return Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
         End Function
 

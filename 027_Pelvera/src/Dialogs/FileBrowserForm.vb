@@ -192,7 +192,7 @@ Public Class FileBrowserForm
                 End If
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.dcs, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.dcs, ex.Message)
         End Try
     End Sub
 
@@ -265,7 +265,7 @@ Public Class FileBrowserForm
                 End If
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.dcr, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.dcr, ex.Message)
 
         End Try
 
@@ -353,7 +353,7 @@ Public Class FileBrowserForm
             ItemGrid.CurrentCell = otherRow.Cells(Strings2.dcm)
 
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.dcq, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.dcq, ex.Message)
         Finally
             ' Runs even after a failed move, so the button states always match the current row.
             UpdateButtons()
@@ -374,7 +374,7 @@ Public Class FileBrowserForm
             ItemGrid.CurrentCell = firstRow.Cells(Strings2.dcm)
 
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.dcp, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.dcp, ex.Message)
         Finally
             UpdateButtons()
         End Try
@@ -392,7 +392,7 @@ Public Class FileBrowserForm
             ItemGrid.CurrentCell = lastRow.Cells(Strings2.dcm)
 
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.dco, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.dco, ex.Message)
         Finally
             UpdateButtons()
         End Try
@@ -412,7 +412,7 @@ Public Class FileBrowserForm
             ItemGrid.CurrentCell = otherRow.Cells(Strings2.dcm)
 
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.dcn, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.dcn, ex.Message)
         Finally
             UpdateButtons()
         End Try
@@ -461,7 +461,7 @@ Public Class FileBrowserForm
                 FolderImages.Images.Add(key, System.Drawing.SystemIcons.Application)
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dcj, key, ex.Message)
         End Try
     End Sub
@@ -623,12 +623,12 @@ Public Class FileBrowserForm
                     End If
 
                 Catch ex As Exception
-                    LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                    LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                         Strings2.cyk, Strings2.dca, ex.Message)
                 End Try
             Next
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dcb, ex.Message)
         Finally
             drives = Nothing
@@ -687,17 +687,17 @@ Public Class FileBrowserForm
                         End If
 
                     Catch ex As Exception
-                        LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                        LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                             Strings2.cyk, Strings2.dbt, Strings2.dbu, ex.Message)
                     End Try
                 Next
             Else
-                LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                     Strings2.cyk, Strings2.dbt, Strings2.dbk, result)
             End If
 
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dbt, ex.Message)
         Finally
             netUtil = Nothing
@@ -755,16 +755,16 @@ Public Class FileBrowserForm
                             item.Tag = ""
                         End If
                     Catch ex As Exception
-                        LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                        LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                             Strings2.cyk, Strings2.dbo, Strings2.dbp, ex.Message)
                     End Try
                 Next
             Else
-                LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                     Strings2.cyk, Strings2.dbo, Strings2.dbk, result)
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dbo, ex.Message)
         Finally
             netUtil = Nothing
@@ -823,17 +823,17 @@ Public Class FileBrowserForm
                         End If
 
                     Catch ex As Exception
-                        LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                        LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                             Strings2.cyk, Strings2.dbi, ex.Message)
                     End Try
                 Next
             Else
-                LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                     Strings2.cyk, Strings2.dbj, Strings2.dbk, result)
 
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dbj, ex.Message)
         Finally
             netUtil = Nothing
@@ -865,7 +865,7 @@ Public Class FileBrowserForm
                 targetList.Items.Clear()
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dax, ex.Message)
         End Try
 
@@ -916,7 +916,7 @@ Public Class FileBrowserForm
                         End If
                         dirInfo = Nothing
                     Catch ex As Exception
-                        LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                        LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                                 Strings2.cyk, Strings2.dax, ex.Message)
                     End Try
                     ' Cancellation is checked after each entry, so a cancelled load leaves a
@@ -924,7 +924,7 @@ Public Class FileBrowserForm
                     If taskRunner.__n63503696df3665f66c9c53e2() Then Exit For
                 Next
             Catch ex As Exception
-                LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                     Strings2.cyk, Strings2.dax, ex.Message)
             End Try
         End If
@@ -963,7 +963,7 @@ Public Class FileBrowserForm
                         End If
 
                     Catch ex As Exception
-                        LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                        LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                             Strings2.cyk, Strings2.dbc, ex.Message)
 
                     Finally
@@ -973,7 +973,7 @@ Public Class FileBrowserForm
                     If taskRunner.__n63503696df3665f66c9c53e2() Then Exit For
                 Next
             Catch ex As Exception
-                LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                     Strings2.cyk, Strings2.dax, ex.Message)
             Finally
                 directories = Nothing
@@ -997,7 +997,7 @@ Public Class FileBrowserForm
             RemoteTree.Select()
             ExpandRemoteRoot(RemoteTree)
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dav, ex.Message)
         End Try
     End Sub
@@ -1010,7 +1010,7 @@ Public Class FileBrowserForm
                 rootNode = CType(treeView.Nodes.Item(0), __n4048d5bc801d08858d6bc65e.RemoteTreeNode)
                 If rootNode IsNot Nothing Then rootNode.Expand()
             Catch ex As Exception
-                LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                     Strings2.cyk, Strings2.dau, ex.Message)
             End Try
         End If
@@ -1038,12 +1038,12 @@ Public Class FileBrowserForm
                         RemoteTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), siteNode)
                     End If
                 Catch ex As Exception
-                    LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                    LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                         Strings2.cyk, Strings2.das, ex.Message)
                 End Try
             Next
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dat, ex.Message)
         End Try
     End Sub
@@ -1074,12 +1074,12 @@ Public Class FileBrowserForm
                         Return
                     End If
                 Catch ex As Exception
-                    LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                    LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                         Strings2.cyk, Strings2.dao, ex.Message)
                 End Try
             Next
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dap, ex.Message)
             Return
         Finally
@@ -1102,7 +1102,7 @@ Public Class FileBrowserForm
         Catch ex As Exception
             ' On failure Nothing is returned, and AddFileIcon then stores a default icon.
             icon = Nothing
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dal, ex.Message)
         Finally
 
@@ -1125,7 +1125,7 @@ Public Class FileBrowserForm
             typeName = info.aoz.ToString
         Catch ex As Exception
             typeName = Strings2.czt
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.dak, ex.Message)
 
         Finally
@@ -1339,7 +1339,7 @@ Public Class FileBrowserForm
             End While
 
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog( _
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                 Strings2.cyk, Strings2.czk, ex.Message)
         Finally
             ApplicationHost.GridPaintSuspender.LockWindowPainting(IntPtr.Zero)
@@ -1434,7 +1434,7 @@ Public Class FileBrowserForm
                     End If
                 End If
             Catch ex As Exception
-                LoggerProvider.LogManager.eWkNW.WriteToLog( _
+                LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
                     Strings2.cyk, Strings2.czd, ex.Message)
 
             Finally
@@ -1479,7 +1479,7 @@ Public Class FileBrowserForm
                 EditPermissions()
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyi, Strings2.cyj, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyi, Strings2.cyj, ex.Message)
         End Try
 
 
@@ -1568,7 +1568,7 @@ Public Class FileBrowserForm
                 Next
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.cyu, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.cyu, ex.Message)
         End Try
     End Sub
     Private Function HasCheckedRows() As Boolean
@@ -1612,7 +1612,7 @@ Public Class FileBrowserForm
                 Next
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyk, Strings2.cyl, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyk, Strings2.cyl, ex.Message)
         End Try
 
     End Sub
@@ -1623,7 +1623,7 @@ Public Class FileBrowserForm
                 EditPermissions()
             End If
         Catch ex As Exception
-            LoggerProvider.LogManager.eWkNW.WriteToLog(Strings2.cyi, Strings2.cyj, ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog(Strings2.cyi, Strings2.cyj, ex.Message)
         End Try
 
 

@@ -231,7 +231,7 @@ Public Class PermissionsForm
                 Catch ex As ApplicationException
                     ' ApplicationException must be caught before Exception. Otherwise this branch
                     ' would be unreachable.
-                    LogManager.eWkNW().WriteToLog(Strings2.cus(), Strings2.cvb(), ex.Message)
+                    LogManager.GetErrorLogWriter().WriteToLog(Strings2.cus(), Strings2.cvb(), ex.Message)
                 Catch ex As Exception
                     _ExceptionError = ex.Message
                 End Try
@@ -244,7 +244,7 @@ Public Class PermissionsForm
                         _ExceptionError = tse.Message
                     End If
                 Catch ex As ApplicationException
-                    LogManager.eWkNW().WriteToLog(Strings2.cus(), Strings2.cvb(), ex.Message)
+                    LogManager.GetErrorLogWriter().WriteToLog(Strings2.cus(), Strings2.cvb(), ex.Message)
                 Catch ex As Exception
                     _ExceptionError = ex.Message
                 End Try
@@ -321,7 +321,7 @@ Public Class PermissionsForm
                         End If
                     End If
                 Catch ex As Exception
-                    LogManager.eWkNW().WriteToLog(Strings2.dnh(), Strings2.dni(), ex.Message)
+                    LogManager.GetErrorLogWriter().WriteToLog(Strings2.dnh(), Strings2.dni(), ex.Message)
                 End Try
             Case Strings2.dnj()
                 _TaskListAssignObj.__n31a2719482419b0b956ec4ca(True)
@@ -352,7 +352,7 @@ Public Class PermissionsForm
                         End If
                     End If
                 Catch ex As Exception
-                    LogManager.eWkNW().WriteToLog(Strings2.dnh(), Strings2.dnl(), ex.Message)
+                    LogManager.GetErrorLogWriter().WriteToLog(Strings2.dnh(), Strings2.dnl(), ex.Message)
                 End Try
         End Select
 
@@ -395,7 +395,7 @@ Public Class PermissionsForm
                     End If
                 Next
             Else
-                LogManager.eWkNW().WriteToLog(Strings2.dmy(), Strings2.dnb(), sourceContext.Url, Tasklistassign)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.dmy(), Strings2.dnb(), sourceContext.Url, Tasklistassign)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -432,7 +432,7 @@ Public Class PermissionsForm
                     End If
                 Next
             Else
-                LogManager.eWkNW().WriteToLog(Strings2.dmy(), Strings2.dmz(), sourceContext.Url, Tasklistassign)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.dmy(), Strings2.dmz(), sourceContext.Url, Tasklistassign)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -516,7 +516,7 @@ Public Class PermissionsForm
                         End If
                         subfolder = Nothing
                     Catch ex As Exception
-                        LogManager.eWkNW().WriteToLog("", Strings2.dax(), ex.Message)
+                        LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dax(), ex.Message)
                     End Try
                     ' Cancellation is checked after every entry, including ones that threw and
                     ' were logged.
@@ -525,7 +525,7 @@ Public Class PermissionsForm
                     End If
                 Next
             Catch ex As Exception
-                LogManager.eWkNW().WriteToLog(Strings2.cyk(), Strings2.dax(), ex.Message)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk(), Strings2.dax(), ex.Message)
             End Try
         End If
         Dim filePath As String
@@ -545,7 +545,7 @@ Public Class PermissionsForm
                         _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dmw(), CInt((processedItemCount / totalItemCount) * 100))
                     End If
                 Catch ex As Exception
-                    LogManager.eWkNW().WriteToLog("", Strings2.dbc(), ex.Message)
+                    LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dbc(), ex.Message)
                 Finally
                     targetfile = Nothing
                 End Try
@@ -554,7 +554,7 @@ Public Class PermissionsForm
                 End If
             Next
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog("", Strings2.dax(), ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dax(), ex.Message)
         Finally
             directories = Nothing
             files = Nothing

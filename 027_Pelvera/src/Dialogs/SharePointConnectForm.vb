@@ -138,7 +138,7 @@ Public Class SharePointConnectForm
             ' An exception while connecting also keeps the dialog open.
             Me.DialogResult = Windows.Forms.DialogResult.None
             MessageBox.Show(ex.Message, Strings2.dow(), Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
-            LoggerProvider.LogManager.eWkNW().WriteToLog(Strings2.dox(), Strings2.dfq(), ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter().WriteToLog(Strings2.dox(), Strings2.dfq(), ex.Message)
         End Try
     End Sub
 
@@ -202,7 +202,7 @@ Public Class SharePointConnectForm
                 ' site address.
                 Me.DialogResult = System.Windows.Forms.DialogResult.None
                 System.Windows.Forms.MessageBox.Show(errorDescription, Strings2.doq(), Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
-                LoggerProvider.LogManager.eWkNW().WriteToLog(Strings2.dmy(), Strings2.dnb(), clientContext.Url, errorDescription)
+                LoggerProvider.LogManager.GetErrorLogWriter().WriteToLog(Strings2.dmy(), Strings2.dnb(), clientContext.Url, errorDescription)
             End If
         Catch ex As Exception
             ' Exceptions are shown but not logged here, unlike the reported-error branch.
@@ -241,7 +241,7 @@ Public Class SharePointConnectForm
             Else
                 Me.DialogResult = System.Windows.Forms.DialogResult.None
                 System.Windows.Forms.MessageBox.Show(errorDescription, Strings2.doq(), Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
-                LoggerProvider.LogManager.eWkNW().WriteToLog(Strings2.dmy(), Strings2.dmz(), clientContext.Url, errorDescription)
+                LoggerProvider.LogManager.GetErrorLogWriter().WriteToLog(Strings2.dmy(), Strings2.dmz(), clientContext.Url, errorDescription)
             End If
         Catch ex As Exception
             Me.DialogResult = System.Windows.Forms.DialogResult.None

@@ -210,7 +210,7 @@ Public Class ShareSelectionForm
                         End If
                         childDirInfo = Nothing
                     Catch ex As Exception
-                        LogManager.eWkNW().WriteToLog("", Strings2.dax, ex.Message)
+                        LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dax, ex.Message)
                     End Try
 
                     If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
@@ -218,7 +218,7 @@ Public Class ShareSelectionForm
                     End If
                 Next
             Catch ex As Exception
-                LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
             End Try
         End If
 
@@ -240,7 +240,7 @@ Public Class ShareSelectionForm
                     End If
 
                 Catch ex As Exception
-                    LogManager.eWkNW().WriteToLog("", Strings2.dbc, ex.Message)
+                    LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dbc, ex.Message)
                 Finally
                     newinfo = Nothing
                 End Try
@@ -249,7 +249,7 @@ Public Class ShareSelectionForm
                 End If
             Next
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog("", Strings2.dax, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dax, ex.Message)
         Finally
             dirs = Nothing
             files = Nothing
@@ -409,7 +409,7 @@ Public Class ShareSelectionForm
                 Me.IconImages.Images.Add(sType, System.Drawing.SystemIcons.Application)
             End If
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dcj, sType, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dcj, sType, ex.Message)
         End Try
     End Sub
     Private Function GetIcon(ByVal sPath As String) As System.Drawing.Icon
@@ -430,7 +430,7 @@ Public Class ShareSelectionForm
             DestroyIcon(CType(SHFI.IconHandle, IntPtr))
         Catch ex As Exception
             fileIcon = Nothing
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dal, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dal, ex.Message)
         Finally
             SHITEM = Nothing
             SHFI = Nothing
@@ -453,7 +453,7 @@ Public Class ShareSelectionForm
             sFileType = SHFI.TypeName.ToString()
         Catch ex As Exception
             sFileType = Strings2.czt
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dak, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dak, ex.Message)
         Finally
             SHITEM = Nothing
             SHFI = Nothing
@@ -515,11 +515,11 @@ Public Class ShareSelectionForm
                         SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                     End If
                 Catch ex As Exception
-                    LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dca, ex.Message)
+                    LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dca, ex.Message)
                 End Try
             Next
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dcb, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dcb, ex.Message)
         Finally
             allDrives = Nothing
         End Try
@@ -561,14 +561,14 @@ Public Class ShareSelectionForm
 
                         End If
                     Catch ex As Exception
-                        LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbt, Strings2.dbu, ex.Message)
+                        LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbt, Strings2.dbu, ex.Message)
                     End Try
                 Next
             Else
-                LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbt, Strings2.dbk, intRes)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbt, Strings2.dbk, intRes)
             End If
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbt, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbt, ex.Message)
         Finally
             objNet = Nothing
             domainArr = Nothing
@@ -613,14 +613,14 @@ Public Class ShareSelectionForm
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception
-                        LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbo, Strings2.dbp, ex.Message)
+                        LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbo, Strings2.dbp, ex.Message)
                     End Try
                 Next
             Else
-                LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbo, Strings2.dbk, intRes)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbo, Strings2.dbk, intRes)
             End If
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbo, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbo, ex.Message)
         Finally
             objNet = Nothing
             serverArray = Nothing
@@ -665,14 +665,14 @@ Public Class ShareSelectionForm
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception
-                        LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbi, ex.Message)
+                        LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbi, ex.Message)
                     End Try
                 Next
             Else
-                LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbj, Strings2.dbk, intRes)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbj, Strings2.dbk, intRes)
             End If
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dbj, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dbj, ex.Message)
         Finally
             objNet = Nothing
             serverArray = Nothing
@@ -700,7 +700,7 @@ Public Class ShareSelectionForm
                 SourceTreeView.Invoke(New ClearNodesDelegate(AddressOf node.Nodes.Clear))
             End If
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
         End Try
         Try
 
@@ -742,7 +742,7 @@ Public Class ShareSelectionForm
                         childDirInfo = Nothing
 
                     Catch ex As Exception
-                        LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
+                        LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
                     End Try
 
                     If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
@@ -751,7 +751,7 @@ Public Class ShareSelectionForm
 
                 Next
             Catch ex As Exception
-                LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
+                LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
 
             End Try
         End If
@@ -883,7 +883,7 @@ Public Class ShareSelectionForm
 
             End If
         Catch ex As Exception
-            LogManager.eWkNW().WriteToLog(Strings2.cyk, Strings2.czd, ex.Message)
+            LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.czd, ex.Message)
         Finally
             Me.SourceTreeView.EndUpdate()
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default

@@ -71,7 +71,7 @@ Partial Public Class ActivityLogReport2
             ' Otherwise the placeholder row is written instead.
             bRunning = True
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(grn(), gsw(), New Object() {gsb(), ex.Message})
+            LogService.GetErrorLogWriter().WriteToLog(grn(), gsw(), New Object() {gsb(), ex.Message})
         Finally
             If Not Command1 Is Nothing Then
                 Command1.Dispose()
@@ -128,7 +128,7 @@ Partial Public Class ActivityLogReport2
                             End While
                         Catch ex As Exception
                             bRunning = False
-                            LogService.eWkNW().WriteToLog(grn(), gsw(), New Object() {gse(), ex.Message})
+                            LogService.GetErrorLogWriter().WriteToLog(grn(), gsw(), New Object() {gse(), ex.Message})
                             MessageBox.Show(ReportHost.__n225c919d3a5af953c53f6bef(), ex.Message, e.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             e.OnEndPage()
@@ -163,7 +163,7 @@ Partial Public Class ActivityLogReport2
             ' error.
             ReportHost.__na8681e1addc28b345904a4d2(grk(), 100)
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(grn(), gsw(), New Object() {gse(), ex.Message})
+            LogService.GetErrorLogWriter().WriteToLog(grn(), gsw(), New Object() {gse(), ex.Message})
         Finally
             ' OnEnd always runs, even after a failure. The reader is closed before the connection
             ' it was reading from.
@@ -216,7 +216,7 @@ Partial Public Class ActivityLogReport2
             Reader = Command.ExecuteReader
             bRunning = True
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(grn(), gsj(), New Object() {gsb(), ex.Message})
+            LogService.GetErrorLogWriter().WriteToLog(grn(), gsj(), New Object() {gsb(), ex.Message})
         Finally
             If Not Command1 Is Nothing Then
                 Command1.Dispose()
@@ -264,7 +264,7 @@ Partial Public Class ActivityLogReport2
                         ' Clearing bRunning ends the page loop after the Finally block has closed
                         ' the page.
                         bRunning = False
-                        LogService.eWkNW().WriteToLog(grn(), gsj(), New Object() {gse(), ex.Message})
+                        LogService.GetErrorLogWriter().WriteToLog(grn(), gsj(), New Object() {gse(), ex.Message})
                         MessageBox.Show(ReportHost.__n225c919d3a5af953c53f6bef(), ex.Message, e.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         e.OnEndPage()
@@ -277,7 +277,7 @@ Partial Public Class ActivityLogReport2
             End If
             ReportHost.__na8681e1addc28b345904a4d2(gsl(), 100)
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(grn(), gsj(), New Object() {gse(), ex.Message})
+            LogService.GetErrorLogWriter().WriteToLog(grn(), gsj(), New Object() {gse(), ex.Message})
         Finally
             e.OnEnd()
             If Not Reader Is Nothing Then

@@ -113,7 +113,7 @@ Partial Public Class ActivityLogReport2
         Catch ex As Exception
             ' The error is logged and not rethrown. The report still completes, showing the
             ' placeholder row.
-            Logging.LogService.eWkNW().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gsb(), ex.Message)
+            Logging.LogService.GetErrorLogWriter().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gsb(), ex.Message)
         Finally
             If _CountCmd IsNot Nothing Then
                 _CountCmd.Dispose()
@@ -181,7 +181,7 @@ Partial Public Class ActivityLogReport2
                             ' A failed row ends paging after the current page is closed. The error
                             ' is logged and shown to the user.
                             isOK = False
-                            Logging.LogService.eWkNW().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gtn(), ex.Message)
+                            Logging.LogService.GetErrorLogWriter().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gtn(), ex.Message)
                             MessageBox.Show(ReportHost.__n225c919d3a5af953c53f6bef(), ex.Message, progress.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                         Finally
                             ' This runs even on failure, so every OnBeginPage has a matching
@@ -232,7 +232,7 @@ Partial Public Class ActivityLogReport2
             progress.OnEnd()
 
         Catch ex As Exception
-            Logging.LogService.eWkNW().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gtq(), ReportStrings.gse(), ex.Message)
+            Logging.LogService.GetErrorLogWriter().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gtq(), ReportStrings.gse(), ex.Message)
 
         Finally
             Contracts.ComInterop.LockWindowPainting(IntPtr.Zero)

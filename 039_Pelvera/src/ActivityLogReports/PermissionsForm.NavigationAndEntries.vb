@@ -236,7 +236,7 @@ Partial Public Class PermissionsForm
             AddOrUpdateListItem(destination, sourcetype, source, isItemExists, defaultvalue)
 
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.din(), ReportStrings.µΊ(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.din(), ReportStrings.µΊ(), ex.Message)
         Finally
             pageDirty = True
         End Try
@@ -255,7 +255,7 @@ Partial Public Class PermissionsForm
             ApplyChanges(SelectedNodeText, pageNodeIndex, False)
 
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.din(), ReportStrings.Н(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.din(), ReportStrings.Н(), ex.Message)
             ' The Finally still runs after this Return, so pageDirty is set even when loading
             ' fails.
             Return
@@ -297,7 +297,7 @@ Partial Public Class PermissionsForm
                 hasChanges = True
             End If
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.din(), ReportStrings.µΉ(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.din(), ReportStrings.µΉ(), ex.Message)
         End Try
     End Sub
 
@@ -364,7 +364,7 @@ Partial Public Class PermissionsForm
                 m_objColumnStore.__nae8954d00b42c4f72eb3491d()
             End If
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.din(), ReportStrings.hqb(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.din(), ReportStrings.hqb(), ex.Message)
         End Try
     End Sub
 
@@ -432,7 +432,7 @@ Partial Public Class PermissionsForm
             End If
 
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.esu(), ReportStrings.hqa(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.esu(), ReportStrings.hqa(), ex.Message)
         Finally
             tableDirty = True
             btnEditCustomField.Enabled = dgCustomFields.Rows.Count > 0
@@ -447,7 +447,7 @@ Partial Public Class PermissionsForm
             dtCustomFields.AcceptChanges()
             btnAddCustomField.Text = ReportStrings.dbt()
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.esu(), ReportStrings.µº(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.esu(), ReportStrings.µº(), ex.Message)
         Finally
             tableDirty = True
             btnEditCustomField.Enabled = False
@@ -604,7 +604,7 @@ Partial Public Class PermissionsForm
                 End If
             End If
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.din(), ReportStrings.hpv(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.din(), ReportStrings.hpv(), ex.Message)
         Finally
             btnRemoveApprovalContentTypeOptions.Enabled = dgApprovalContentTypeOptions.Rows.Count > 0
             btnRemoveAllApprovalContentTypeOptions.Enabled = dgApprovalContentTypeOptions.Rows.Count > 0
@@ -616,7 +616,7 @@ Partial Public Class PermissionsForm
             m_dtApprovalContentTypeOptions.Rows.Clear()
             m_dtApprovalContentTypeOptions.AcceptChanges()
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.esu(), ReportStrings.µµ(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.esu(), ReportStrings.µµ(), ex.Message)
         Finally
             templateDirty = True
             hasChanges = True
@@ -646,7 +646,7 @@ Partial Public Class PermissionsForm
             HTML = New System.Text.StringBuilder
             statusoutput = True
         Catch ex As Exception
-            LogService.eWkNW().WriteToLog(ReportStrings.djj(), ReportStrings.hhm(), ex.Message)
+            LogService.GetErrorLogWriter().WriteToLog(ReportStrings.djj(), ReportStrings.hhm(), ex.Message)
         End Try
         Return statusoutput
     End Function

@@ -26,7 +26,7 @@ Namespace ApplicationServices
             Return ErrorLog.ActiveErrorLogWriter
         End Function
 
-        Public Shared Function eWkNW() As IErrorLogWriter
+        Public Shared Function GetErrorLogWriter() As IErrorLogWriter
             Return ErrorLog.ActiveErrorLogWriter
         End Function
 

@@ -289,7 +289,7 @@ Namespace Logging
 
     Partial Public NotInheritable Class LogService
 
-        Public Shared Function eWkNW() As Pelvera.Windows.Application.Logging.IErrorLogWriter
+        Public Shared Function GetErrorLogWriter() As Pelvera.Windows.Application.Logging.IErrorLogWriter
             Return Instance
         End Function
 

@@ -3,7 +3,7 @@
 ' site model (032): the site is opened with SiteServices.SiteClient (032's HttpRequestManager), the list at the
 ' typed address is found in it (SPWeb.GetList), and its fields are handed on as reference items by their display
 ' names. The reference column templates are 035's DefaultReferenceMapping (TemplateCatalog); the fields that the
-' dialogs keep and no half declares; the dialogs' log under the name they call it by (AppHost.eWkNW).
+' dialogs keep and no half declares; the dialogs' log under the name they call it by (AppHost.GetErrorLogWriter).
 Imports System.Runtime.CompilerServices
 Imports Pelvera.SharePoint.Remoting
 
@@ -184,7 +184,7 @@ Namespace AppHost
     Public Module ReferenceSelectionLog
 
         ''' <summary>The application's active error log writer (the reference settings dialog's name for it).</summary>
-        Public Function eWkNW() As Pelvera.Windows.Application.Logging.IErrorLogWriter
+        Public Function GetErrorLogWriter() As Pelvera.Windows.Application.Logging.IErrorLogWriter
             Return Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
         End Function
 

@@ -173,7 +173,7 @@ Public Partial Class MetadataMigrationPage
             End If
 
         Catch ex As Exception
-            Logging.LogService.eWkNW.WriteToLog(ReportStrings.fqi, ReportStrings.fqu, ex.Message)
+            Logging.LogService.GetErrorLogWriter.WriteToLog(ReportStrings.fqi, ReportStrings.fqu, ex.Message)
         End Try
     End Sub
 
@@ -222,7 +222,7 @@ Public Partial Class MetadataMigrationPage
             End If
 
         Catch ex As Exception
-            Logging.LogService.eWkNW.WriteToLog(ReportStrings.fqi, ReportStrings.fqr, ex.Message)
+            Logging.LogService.GetErrorLogWriter.WriteToLog(ReportStrings.fqi, ReportStrings.fqr, ex.Message)
         End Try
     End Sub
 
@@ -265,7 +265,7 @@ Public Partial Class MetadataMigrationPage
                 Me.RuleTabs.TabPages(2).Text = ReportStrings.fqo
             End If
         Catch ex As Exception
-            Logging.LogService.eWkNW.WriteToLog(ReportStrings.fqi, ReportStrings.fqp, ex.Message)
+            Logging.LogService.GetErrorLogWriter.WriteToLog(ReportStrings.fqi, ReportStrings.fqp, ex.Message)
         End Try
     End Sub
 
@@ -378,7 +378,7 @@ Public Partial Class MetadataMigrationPage
             End If
         Catch ex As Exception
             ' A failure part-way through leaves the rule lists cleared or partly refilled.
-            Logging.LogService.eWkNW.WriteToLog(ReportStrings.fqi, ReportStrings.dzj, ex.Message)
+            Logging.LogService.GetErrorLogWriter.WriteToLog(ReportStrings.fqi, ReportStrings.dzj, ex.Message)
         Finally
             ' The base Save runs in Finally, so it happens even when copying the rules failed.
             MyBase.Save()
@@ -454,7 +454,7 @@ Public Partial Class MetadataMigrationPage
                 End If
             End If
         Catch ex As Exception
-            Logging.LogService.eWkNW.WriteToLog(ReportStrings.fqi, ReportStrings.fqm, ex.Message)
+            Logging.LogService.GetErrorLogWriter.WriteToLog(ReportStrings.fqi, ReportStrings.fqm, ex.Message)
         End Try
     End Sub
 
@@ -486,7 +486,7 @@ Public Partial Class MetadataMigrationPage
                 End If
             End If
         Catch ex As Exception
-            Logging.LogService.eWkNW.WriteToLog(ReportStrings.fqi, ReportStrings.fqj, ex.Message)
+            Logging.LogService.GetErrorLogWriter.WriteToLog(ReportStrings.fqi, ReportStrings.fqj, ex.Message)
         End Try
     End Sub
 
@@ -518,7 +518,7 @@ Public Partial Class MetadataMigrationPage
                 End If
             End If
         Catch ex As Exception
-            Logging.LogService.eWkNW.WriteToLog(ReportStrings.fqe, ReportStrings.fqf, ex.Message)
+            Logging.LogService.GetErrorLogWriter.WriteToLog(ReportStrings.fqe, ReportStrings.fqf, ex.Message)
         End Try
     End Sub
 

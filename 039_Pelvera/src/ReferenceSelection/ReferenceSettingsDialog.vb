@@ -97,8 +97,8 @@ Partial Public Class ReferenceSettingsDialog
             ' management form.
             Me.GetCommonReferenceColumnTemplates() 'Repopulate combobox after managing templates
         Catch ex As System.Exception
-            MessageBox.Show(ex.Message, AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dit(), ResourceStrings.dji(), ex.Message)
+            MessageBox.Show(ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.dji(), ex.Message)
         End Try
 
     End Sub
@@ -153,7 +153,7 @@ Partial Public Class ReferenceSettingsDialog
 
         ' This guard is what keeps SetReferenceText from running with an empty selection.
         If Me.AvailableFieldsListBox.SelectedItems.Count = 0 Then
-            MessageBox.Show(ResourceStrings.cyu(), AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ResourceStrings.cyu(), AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             Me.SetReferenceText()
         End If
@@ -258,7 +258,7 @@ Partial Public Class ReferenceSettingsDialog
                 End If
             End If
         Catch ex As System.Exception
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dit(), ResourceStrings.djg(), ex.Message)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.djg(), ex.Message)
         End Try
 
     End Sub
@@ -324,7 +324,7 @@ Partial Public Class ReferenceSettingsDialog
         Next
 
         If Me.AvailableFieldsListBox.Items.Count = 0 Then
-            MessageBox.Show(ResourceStrings.djb(), AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ResourceStrings.djb(), AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 
         Me.SetReferenceButton.Enabled = (Me.AvailableFieldsListBox.Items.Count > 0)
@@ -362,7 +362,7 @@ Partial Public Class ReferenceSettingsDialog
             Me.templateTable.AcceptChanges()
         Catch ex As System.Exception
             MessageBox.Show(ex.Message, ResourceStrings.cyr(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dit(), ResourceStrings.diz(), ex.Message)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.diz(), ex.Message)
         End Try
 
     End Sub
@@ -372,13 +372,13 @@ Partial Public Class ReferenceSettingsDialog
         ' The per-list option needs no check here and always passes.
         If Me.UseCommonReferenceRadioButton.Checked Then
             If String.IsNullOrEmpty(Me.CommonReferenceComboBox.Text.Trim()) Then
-                MessageBox.Show(ResourceStrings.div(), AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(ResourceStrings.div(), AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
 
         ElseIf Me.UsePredefinedTemplateRadioButton.Checked Then
             If String.IsNullOrEmpty(Me.TemplateNameComboBox.Text.Trim()) Then
-                MessageBox.Show(ResourceStrings.diw(), AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(ResourceStrings.diw(), AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
         End If
@@ -414,7 +414,7 @@ Partial Public Class ReferenceSettingsDialog
         Catch ex As System.Exception
             ' Failures here are only logged, and OKButton_Click still sets DialogResult to OK
             ' afterwards.
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dit(), ResourceStrings.µ(), ex.Message)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.µ(), ex.Message)
         End Try
 
     End Sub
@@ -441,7 +441,7 @@ Partial Public Class ReferenceSettingsDialog
     Private Function ValidateInput() As Boolean
 
         If String.IsNullOrEmpty(Me.UrlTextBox.Text.Trim()) Then
-            MessageBox.Show(ResourceStrings.diu(), AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ResourceStrings.diu(), AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Me.UrlTextBox.Focus()
             Return False
         End If
@@ -472,7 +472,7 @@ Partial Public Class ReferenceSettingsDialog
                     Me.currentList = Me.SWwCbZ.xmaZdZ()
                 Case Else
                     MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
-                                    AppHost.eWkNW().ProductName, _
+                                    AppHost.GetErrorLogWriter().ProductName, _
                                     MessageBoxButtons.OK, _
                                     MessageBoxIcon.Exclamation)
             End Select
@@ -494,12 +494,12 @@ Partial Public Class ReferenceSettingsDialog
         Catch ex As RemoteException
             ' The Tag is cleared after a failure so that Go can retry the same URL.
             Me.UrlTextBox.Tag = ""
-            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
+            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
         Catch ex As System.Exception
             Me.UrlTextBox.Tag = ""
-            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
+            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
         End Try
 
     End Sub

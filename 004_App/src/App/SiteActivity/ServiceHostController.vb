@@ -23,9 +23,9 @@ Namespace App.SiteActivity
                 objServiceHost = New ServiceHost(objXPlicaClient, New Uri() {New Uri(strBaseAddress)})
                 objServiceHost.AddServiceEndpoint(GetType(ISiteActivityService), New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), ResourceTable.LoadTextAt734())
                 objServiceHost.Open()
-                eWkNW.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1274(), ResourceTable.LoadTextAt1206())
+                GetErrorLogWriter.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1274(), ResourceTable.LoadTextAt1206())
             Catch ex As Exception
-                eWkNW.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1274(), ex.Message)
+                GetErrorLogWriter.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1274(), ex.Message)
             End Try
         End Sub
 
@@ -36,10 +36,10 @@ Namespace App.SiteActivity
             Try
                 If objServiceHost IsNot Nothing Then
                     objServiceHost.Close()
-                    eWkNW.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1274(), ResourceTable.LoadTextAt958())
+                    GetErrorLogWriter.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1274(), ResourceTable.LoadTextAt958())
                 End If
             Catch ex As Exception
-                eWkNW.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1076(), ex.Message)
+                GetErrorLogWriter.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1076(), ex.Message)
             End Try
         End Sub
 

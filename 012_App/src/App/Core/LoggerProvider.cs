@@ -7,7 +7,7 @@ namespace App.Core
     /// </summary>
     internal static class LoggerProvider
     {
-        internal static IErrorLogWriter eWkNW() => ErrorLog.ActiveErrorLogWriter;
+        internal static IErrorLogWriter GetErrorLogWriter() => ErrorLog.ActiveErrorLogWriter;
 
         internal static IErrorLogWriter GetInstance() => ErrorLog.ActiveErrorLogWriter;
     }

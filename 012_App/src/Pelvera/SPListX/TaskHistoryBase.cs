@@ -206,7 +206,7 @@ namespace Pelvera.SPListX
                             }
                             catch (Exception ex)
                             {
-                                LoggerProvider.eWkNW().WriteToLog(StringTable.ν(), StringTable.δ(), new Object[] { ex.Message, taskHistoryFilePath });
+                                LoggerProvider.GetErrorLogWriter().WriteToLog(StringTable.ν(), StringTable.δ(), new Object[] { ex.Message, taskHistoryFilePath });
                             }
                         }
                     }
@@ -215,7 +215,7 @@ namespace Pelvera.SPListX
                 {
                     // The outer catch covers failures while listing the task's run folders. The
                     // table then keeps whatever was merged before the error.
-                    LoggerProvider.eWkNW().WriteToLog(StringTable.ν(), StringTable.δ(), ex.Message);
+                    LoggerProvider.GetErrorLogWriter().WriteToLog(StringTable.ν(), StringTable.δ(), ex.Message);
                 }
             }
             else
@@ -231,7 +231,7 @@ namespace Pelvera.SPListX
                 {
                     // A failure while reading the single file is logged and leaves the table
                     // empty, or partly filled, without failing construction of the history.
-                    LoggerProvider.eWkNW().WriteToLog(StringTable.ν(), StringTable.δ(), new Object[] { StringTable.ς(), ex.Message });
+                    LoggerProvider.GetErrorLogWriter().WriteToLog(StringTable.ν(), StringTable.δ(), new Object[] { StringTable.ς(), ex.Message });
                 }
             }
         }
@@ -256,7 +256,7 @@ namespace Pelvera.SPListX
             }
             catch (Exception ex)
             {
-                LoggerProvider.eWkNW().WriteToLog(StringTable.ν(), StringTable.ρ(), ex.Message);
+                LoggerProvider.GetErrorLogWriter().WriteToLog(StringTable.ν(), StringTable.ρ(), ex.Message);
             }
             finally
             {
@@ -356,7 +356,7 @@ namespace Pelvera.SPListX
             catch (Exception ex)
             {
                 // Any failure stops the pass, and folders after the failing one stay unflagged.
-                LoggerProvider.eWkNW().WriteToLog(StringTable.ν(), StringTable.π(), ex.Message);
+                LoggerProvider.GetErrorLogWriter().WriteToLog(StringTable.ν(), StringTable.π(), ex.Message);
             }
         }
 
@@ -380,7 +380,7 @@ namespace Pelvera.SPListX
             }
             catch (Exception ex)
             {
-                LoggerProvider.eWkNW().WriteToLog(StringTable.ν(), StringTable.ξ(), ex.Message);
+                LoggerProvider.GetErrorLogWriter().WriteToLog(StringTable.ν(), StringTable.ξ(), ex.Message);
             }
         }
     }

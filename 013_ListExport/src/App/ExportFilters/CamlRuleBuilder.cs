@@ -49,7 +49,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt28092Len32(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt28092Len32(), exception.Message);
             }
             return matchedToken;
         }
@@ -99,7 +99,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt44434Len40(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt44434Len40(), exception.Message);
             }
             return str;
         }
@@ -225,7 +225,7 @@ namespace App.ExportFilters {
             {
                 query = string.Empty;
                 skipped = true;
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt41416Len36(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt41416Len36(), exception.Message);
             }
         }
 
@@ -400,7 +400,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt39426Len56(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt39426Len56(), exception.Message);
             }
             return result;
         }
@@ -573,7 +573,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt39426Len56(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt39426Len56(), exception.Message);
             }
             return result;
         }
@@ -615,7 +615,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt37932Len40(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt37932Len40(), exception.Message);
                 flag = false;
             }
             return flag;
@@ -710,7 +710,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt36822Len54(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt36822Len54(), exception.Message);
             }
             return expression;
         }
@@ -761,7 +761,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt45158Len48(), new object[] { rangeName, exception.Message });
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt45158Len48(), new object[] { rangeName, exception.Message });
             }
             return result;
         }
@@ -877,7 +877,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt32544Len40(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt32544Len40(), exception.Message);
             }
         }
 
@@ -892,7 +892,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt31144Len38(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt31144Len38(), exception.Message);
             }
             return str;
         }
@@ -951,7 +951,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt29946Len34(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt29946Len34(), exception.Message);
             }
         }
 
@@ -1006,13 +1006,13 @@ namespace App.ExportFilters {
                         // DayOfWeek has only seven values, so this branch only logs; time2 would
                         // stay at DateTime.MinValue.
                         default:
-                            LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.Һ(), StringTable.һ());
+                            LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.Һ(), StringTable.һ());
                             break;
                     }
                 }
                 catch (Exception exception)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.Һ(), exception.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.Һ(), exception.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinThisMonth)
@@ -1026,7 +1026,7 @@ namespace App.ExportFilters {
                 }
                 catch (Exception exception2)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.Ә(), exception2.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.Ә(), exception2.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastWeek)
@@ -1070,7 +1070,7 @@ namespace App.ExportFilters {
                 }
                 catch (Exception exception3)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ә(), exception3.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ә(), exception3.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastMonth)
@@ -1086,7 +1086,7 @@ namespace App.ExportFilters {
                 }
                 catch (Exception exception4)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.Ө(), exception4.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.Ө(), exception4.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnToday)
@@ -1097,7 +1097,7 @@ namespace App.ExportFilters {
                 }
                 catch (Exception exception5)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ө(), exception5.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ө(), exception5.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnYesterday)
@@ -1108,7 +1108,7 @@ namespace App.ExportFilters {
                 }
                 catch (Exception exception6)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt39482Len26(), exception6.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt39482Len26(), exception6.Message);
                 }
             }
             else if (range == DateRangeEnum.LastOneWeek)
@@ -1121,7 +1121,7 @@ namespace App.ExportFilters {
                 }
                 catch (Exception exception7)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt27958Len22(), exception7.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt27958Len22(), exception7.Message);
                 }
             }
             else if (range == DateRangeEnum.LastTwoWeek)
@@ -1134,7 +1134,7 @@ namespace App.ExportFilters {
                 }
                 catch (Exception exception8)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt38094Len22(), exception8.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ReadStringAt38094Len22(), exception8.Message);
                 }
             }
             // Every range that does not set a start leaves it at DateTime.MinValue, so callers
@@ -1160,7 +1160,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.ҹ(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.ҹ(), exception.Message);
             }
         }
 
@@ -1244,7 +1244,7 @@ namespace App.ExportFilters {
             }
             catch (Exception exception)
             {
-                LogProvider.eWkNW().WriteToLog(StringTable.Ҹ(), StringTable.Я(), exception.Message);
+                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ҹ(), StringTable.Я(), exception.Message);
             }
             return HttpUtility.HtmlEncode(value);
         }

@@ -49,7 +49,7 @@ namespace App.ExportFilters
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Ю(), StringTable.ў(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ю(), StringTable.ў(), ex.Message);
             }
             return filter;
         }
@@ -69,7 +69,7 @@ namespace App.ExportFilters
             }
             catch (XPathException ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Ю(), StringTable.ћ(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ю(), StringTable.ћ(), ex.Message);
                 return false;
             }
             return true;
@@ -159,7 +159,7 @@ namespace App.ExportFilters
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Ю(), StringTable.њ(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ю(), StringTable.њ(), ex.Message);
             }
             if (!isSimple)
             {
@@ -242,7 +242,7 @@ namespace App.ExportFilters
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Ю(), StringTable.м(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ю(), StringTable.м(), ex.Message);
             }
             return operatorName;
         }
@@ -268,7 +268,7 @@ namespace App.ExportFilters
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Ю(), StringTable.Я(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Ю(), StringTable.Я(), ex.Message);
             }
             return result;
         }

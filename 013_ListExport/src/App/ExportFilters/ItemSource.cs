@@ -174,7 +174,7 @@ namespace App.ExportFilters
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Г(), StringTable.М(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Г(), StringTable.М(), ex.Message);
             }
         }
 
@@ -228,7 +228,7 @@ namespace App.ExportFilters
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Г(), StringTable.Л(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Г(), StringTable.Л(), ex.Message);
             }
         }
 
@@ -274,7 +274,7 @@ namespace App.ExportFilters
                 }
                 catch (Exception ex)
                 {
-                    Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.Г(), StringTable.Д(), ex.Message);
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.Г(), StringTable.Д(), ex.Message);
                     failed = true;
                 }
                 finally
@@ -373,7 +373,7 @@ namespace App.ExportFilters
             {
                 failed = true;
                 message = ex.Message;
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt22176Len24(), StringTable.Џ(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt22176Len24(), StringTable.Џ(), ex.Message);
             }
             finally
             {
@@ -424,7 +424,7 @@ namespace App.ExportFilters
             {
                 failed = true;
                 message = ex.Message;
-                Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt22176Len24(), StringTable.Џ(), ex.Message);
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt22176Len24(), StringTable.Џ(), ex.Message);
             }
             if (failed)
             {

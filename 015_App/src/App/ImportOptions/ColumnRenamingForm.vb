@@ -43,7 +43,7 @@ Partial Public Class ColumnRenamingForm : Inherits System.Windows.Forms.Form
         Catch ex As Exception
             ' The error is logged and not rethrown, so the dialog still opens with whatever was
             ' loaded before the failure.
-            Logging.ErrorLogger.eWkNW.WriteToLog("CopyColumnListRenamingForm", "Initialization", ex.Message)
+            Logging.ErrorLogger.GetErrorLogWriter.WriteToLog("CopyColumnListRenamingForm", "Initialization", ex.Message)
         Finally
             ' EndUpdate is in Finally so the list view redraws again even if copying the items
             ' fails.
@@ -114,7 +114,7 @@ Partial Public Class ColumnRenamingForm : Inherits System.Windows.Forms.Form
                 EnableButtons()
             End If
         Catch ex As Exception
-            Logging.ErrorLogger.eWkNW.WriteToLog("CopyColumnListRenamingForm", "Add Button Click", ex.Message)
+            Logging.ErrorLogger.GetErrorLogWriter.WriteToLog("CopyColumnListRenamingForm", "Add Button Click", ex.Message)
         End Try
     End Sub
 
@@ -145,11 +145,11 @@ Partial Public Class ColumnRenamingForm : Inherits System.Windows.Forms.Form
         ' In combo box mode only the alternate name is checked, since the drop-down list always
         ' has a selection.
         If String.IsNullOrEmpty(Me.ColumnNameTextBox.Text.Trim()) And String.IsNullOrEmpty(Me.AlternateColumnTextBox.Text.Trim()) And Me.ColumnNameTextBox.Visible Then
-            MessageBox.Show(StringTable.euf(), Logging.ErrorLogger.eWkNW.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(StringTable.euf(), Logging.ErrorLogger.GetErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         ElseIf String.IsNullOrEmpty(Me.ColumnNameTextBox.Text.Trim()) And Me.ColumnNameTextBox.Visible Then
-            MessageBox.Show(StringTable.eug(), Logging.ErrorLogger.eWkNW.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(StringTable.eug(), Logging.ErrorLogger.GetErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         ElseIf String.IsNullOrEmpty(Me.AlternateColumnTextBox.Text.Trim()) Then
-            MessageBox.Show(StringTable.euh(), Logging.ErrorLogger.eWkNW.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(StringTable.euh(), Logging.ErrorLogger.GetErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
             isInputValid = True
         End If

@@ -141,7 +141,7 @@ Public Class ExportConditionForm
         Catch ex As Exception
             ' On an exception, the target collection keeps whatever was added before the failure,
             ' and the error is only logged.
-            ErrorLogger.eWkNW().WriteToLog(StringTable.ern(), StringTable.erp(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.ern(), StringTable.erp(), ex.Message)
         End Try
     End Sub
 
@@ -237,7 +237,7 @@ Public Class ExportConditionForm
                 Next
             End If
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.ern(), StringTable.ero(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.ern(), StringTable.ero(), ex.Message)
         End Try
     End Sub
 
@@ -375,7 +375,7 @@ Public Class ExportConditionForm
                 End If
             End If
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.erc(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.erc(), ex.Message)
         End Try
     End Sub
 
@@ -508,7 +508,7 @@ Public Class ExportConditionForm
                 End If
             Next
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.erb(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.erb(), ex.Message)
         Finally
             ' This runs in Finally, so the comparison is still made after a logged exception,
             ' using the totals reached so far.
@@ -537,7 +537,7 @@ Public Class ExportConditionForm
         Catch ex As Exception
             ' If IndexOf throws, for example on a Nothing srcStr, the error is logged and the
             ' function ends without a Return, so VB returns 0.
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.era(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.era(), ex.Message)
         End Try
     End Function
 
@@ -563,7 +563,7 @@ Public Class ExportConditionForm
             End If
         Catch ex As Exception
             retval = False
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.DecodeAt10480Len16(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.DecodeAt10480Len16(), ex.Message)
         End Try
         Return retval
     End Function
@@ -612,7 +612,7 @@ Public Class ExportConditionForm
             End If
         Catch ex As Exception
             isValid = False
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.eqx(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.eqx(), ex.Message)
         End Try
         Return isValid
     End Function
@@ -859,7 +859,7 @@ Public Class ExportConditionForm
                 ValueText.Focus()
             End If
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.DecodeAt124972Len26(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.DecodeAt124972Len26(), ex.Message)
         End Try
     End Sub
 
@@ -906,7 +906,7 @@ Public Class ExportConditionForm
                 RulesList.Items(index) = selectedText
             End If
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.eqh(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.eqh(), ex.Message)
         End Try
     End Sub
 
@@ -956,7 +956,7 @@ Public Class ExportConditionForm
                 RulesList.Items(index) = selectedText
             End If
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.eqg(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.eqg(), ex.Message)
         End Try
     End Sub
 
@@ -1004,7 +1004,7 @@ Public Class ExportConditionForm
                 DisableCondition(False)
             End If
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.eqd(), StringTable.eqe(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.eqd(), StringTable.eqe(), ex.Message)
         End Try
     End Sub
 
@@ -1215,7 +1215,7 @@ Public Class ExportConditionForm
 
             End If
         Catch ex As Exception
-            ErrorLogger.eWkNW().WriteToLog(StringTable.epm(), StringTable.epn(), ex.Message)
+            ErrorLogger.GetErrorLogWriter().WriteToLog(StringTable.epm(), StringTable.epn(), ex.Message)
         End Try
     End Sub
 

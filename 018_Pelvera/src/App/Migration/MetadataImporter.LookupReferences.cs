@@ -61,7 +61,7 @@ namespace App.Migration
                         }
                         else
                         {
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clp(), new object[] { Strings.clo(), string.Concat(associationList.BYp5WZ(), Strings.clq()) });
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clp(), new object[] { Strings.clo(), string.Concat(associationList.BYp5WZ(), Strings.clq()) });
                         }
                     }
 
@@ -144,7 +144,7 @@ namespace App.Migration
                             }
                             else
                             {
-                                Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clp(), new object[] { Strings.bsm(), string.Concat(Strings.bsl(), hisList.BYp5WZ()) });
+                                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clp(), new object[] { Strings.bsm(), string.Concat(Strings.bsl(), hisList.BYp5WZ()) });
                             }
                         }
                     }
@@ -169,7 +169,7 @@ namespace App.Migration
                             }
                             else
                             {
-                                Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clp(), new object[] { Strings.bsk(), string.Concat(Strings.bsl(), taskList.BYp5WZ()) });
+                                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clp(), new object[] { Strings.bsk(), string.Concat(Strings.bsl(), taskList.BYp5WZ()) });
                             }
                         }
                     }
@@ -207,7 +207,7 @@ namespace App.Migration
                     }
                 }
             }
-            catch (Exception ex) { Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clp(), new object[] { SourceWfDetails.Name, srcWfFullName, ex.Message }); }
+            catch (Exception ex) { Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clp(), new object[] { SourceWfDetails.Name, srcWfFullName, ex.Message }); }
         }
 
         #endregion
@@ -233,7 +233,7 @@ namespace App.Migration
 
                 if (!assoXpcDoc.__ncaf97de34d89f8a7e0b0c006())
                 {
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clb(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clb(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
 
                     return false;
                 }
@@ -242,7 +242,7 @@ namespace App.Migration
 
                 if (_xmlStream == null)
                 {
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clb(), new object[] { SourceWfDetails.Name, SrcWfName });
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clb(), new object[] { SourceWfDetails.Name, SrcWfName });
 
                     return false;
                 }
@@ -284,7 +284,7 @@ namespace App.Migration
 
                     if (_xmlStream == null)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.cle(), new object[] { SourceWfDetails.Name, SrcWfName });
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.cle(), new object[] { SourceWfDetails.Name, SrcWfName });
 
                         return false;
                     }
@@ -324,7 +324,7 @@ namespace App.Migration
                 DocumentFile wfXpcDoc = ControlFlowList.r0cFN(wfDocumentLocation, string.Concat(wfLibDocumentLocation, Strings.bme(), wfDocumentLocation));
                 if (!wfXpcDoc.__ncaf97de34d89f8a7e0b0c006())
                 {
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clg(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clg(), new object[] { Strings.clc(), SourceWfDetails.Name, SrcWfName });
 
                     return false;
                 }
@@ -332,7 +332,7 @@ namespace App.Migration
 
                 if (_xmlStream == null)
                 {
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clg(), new object[] { SourceWfDetails.Name, SrcWfName });
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clg(), new object[] { SourceWfDetails.Name, SrcWfName });
 
                     return false;
                 }
@@ -391,13 +391,13 @@ namespace App.Migration
                         ed = string.Concat(Strings.bpq(), SourceWfDetails.Name, Strings.bpr());
                         xmw2z = srcAssoListXml;
                         oJu9V();
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clh(), new object[] { Strings.cli(), SourceWfDetails.Name, srcAssoListXml });
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clh(), new object[] { Strings.cli(), SourceWfDetails.Name, srcAssoListXml });
                     }
                 }
             }
             catch (Exception ex)
             {
-                Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.clh(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message });
+                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clh(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message });
             }
             // A caught exception is logged and the method still returns true. False comes only
             // from a missing association or definition file, or from a stream that could not be
@@ -424,7 +424,7 @@ namespace App.Migration
 
                     if (_xmlStream == null)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.cky(), new object[] { SourceWfDetails.Name, SrcWfName });
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.cky(), new object[] { SourceWfDetails.Name, SrcWfName });
 
                         return false;
                     }
@@ -449,7 +449,7 @@ namespace App.Migration
                     wfConfigXpcDoc.ResetStatus();
                 }
             }
-            catch (Exception ex) { Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.ckz(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
+            catch (Exception ex) { Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.ckz(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
 
             return true;
         }
@@ -503,7 +503,7 @@ namespace App.Migration
 
                 }
             }
-            catch (Exception ex) { Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.ckw(), ex.Message); }
+            catch (Exception ex) { Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.ckw(), ex.Message); }
             return strm;
         }
 
@@ -550,7 +550,7 @@ namespace App.Migration
                     xd.InnerXml = xd.InnerXml.Replace(Strings.cjz(), Strings.cka());
                 }
             }
-            catch (Exception ex) { Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.ckv(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
+            catch (Exception ex) { Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.ckv(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
         }
 
         private void RewriteLookupAttributes(XmlNodeList nodes, DocumentSetRef taskList, __n9571a7e38acef1757c493517.ExportRequest targetRequest, string logMessage)
@@ -591,7 +591,7 @@ namespace App.Migration
                                 }
                                 else
                                 {
-                                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), logMessage, new object[] { Strings.ckr(), srcRefList.BYp5WZ() });
+                                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), logMessage, new object[] { Strings.ckr(), srcRefList.BYp5WZ() });
                                 }
                             }
                         }
@@ -618,7 +618,7 @@ namespace App.Migration
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), logMessage, new object[] { attr.Value, ex.Message });
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), logMessage, new object[] { attr.Value, ex.Message });
                     }
                 }
             }
@@ -653,12 +653,12 @@ namespace App.Migration
                         }
                         catch (Exception ex)
                         {
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.ckb(), new object[] { attr.Value, ex.Message });
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.ckb(), new object[] { attr.Value, ex.Message });
                         }
                     }
                 }
             }
-            catch (Exception ex) { Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.ckc(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
+            catch (Exception ex) { Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.ckc(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
         }
 
         #endregion

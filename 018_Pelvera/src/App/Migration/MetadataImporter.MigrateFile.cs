@@ -87,7 +87,7 @@ namespace App.Migration
                         catch (System.Exception ex)
                         {
                             downloadFailed = true;
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmc(), ex.Message);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), ex.Message);
                         }
                     }
                     else if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
@@ -141,7 +141,7 @@ namespace App.Migration
                         catch (System.Exception ex)
                         {
                             downloadFailed = true;
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cme(), ex.Message);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cme(), ex.Message);
                         }
                     }
                     else
@@ -158,7 +158,7 @@ namespace App.Migration
                         stream = listItem.__n0f3305955420f1db4e7d83b2(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Proxy);
 
                     if (stream != null)
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmf());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmf());
                 }
 
                 bool shouldUpload = true;
@@ -195,19 +195,19 @@ namespace App.Migration
                         {
                             System.Version existingVersionNumber = System.Version.Parse(existingVersionLabel);
                             isNewerVersion = versionNumber > existingVersionNumber;
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmg(), versionNumber, existingVersionNumber);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmg(), versionNumber, existingVersionNumber);
                         }
                     }
                     catch (System.Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
                     }
 
                     // A strictly later modified date wins on its own. Equal dates fall back to the
                     // version comparison.
                     shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
                     uODUA = shouldUpload;
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
                 }
                 else if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
                 {
@@ -272,18 +272,18 @@ namespace App.Migration
                             {
                                 double existingVersionNumber = System.Convert.ToDouble(existingVersionLabel);
                                 isNewerVersion = versionNumber > existingVersionNumber;
-                                Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmi(), versionNumber, existingVersionNumber);
+                                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmi(), versionNumber, existingVersionNumber);
                             }
                         }
                         catch (System.Exception ex)
                         {
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
                         }
                     }
 
                     shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
 
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmj(),
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmj(),
                         itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
 
                     if (!shouldUpload)
@@ -423,7 +423,7 @@ namespace App.Migration
                 // exists.
                 if (stream == null)
                 {
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmm());
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmm());
                     if (SiteSettings.__n44743630dc4ac83e8f128480() == 1 && shouldUpload == false)
                         return false;
                 }
@@ -535,7 +535,7 @@ namespace App.Migration
                                 }
                                 catch (System.Exception ex)
                                 {
-                                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(),
+                                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(),
                                         Strings.cmo(), targetFile.RpBinZ(), ex.Message);
                                 }
 
@@ -565,7 +565,7 @@ namespace App.Migration
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(),
+                                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(),
                                             Strings.cmp(), ex.Message);
                                     }
                                 }
@@ -594,14 +594,14 @@ namespace App.Migration
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(),
+                                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(),
                                                 Strings.cmq(), ex.Message);
                                         }
                                 }
                             }
                             catch (System.Exception ex)
                             {
-                                Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(),
+                                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(),
                                     Strings.cmr(), ex.Message);
                             }
 
@@ -623,7 +623,7 @@ namespace App.Migration
                                 }
                                 catch (System.Exception ex)
                                 {
-                                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cms(), ex.Message);
+                                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cms(), ex.Message);
                                 }
                             }
                         }
@@ -682,7 +682,7 @@ namespace App.Migration
                     }
                     catch (System.Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(),
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(),
                             Strings.cmu(), ex.Message);
                     }
                 }
@@ -719,7 +719,7 @@ namespace App.Migration
                     }
                     catch (System.Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(
                             Strings.bml(), Strings.cmv(), ex.Message);
                     }
                 }
@@ -727,7 +727,7 @@ namespace App.Migration
             catch (System.Exception ex)
             {
                 succeeded = false;
-                Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.cmc(), ex.Message);
+                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.cmc(), ex.Message);
                 // Status -1 together with the exception message are the values oJu9V reports after
                 // isListRuleActive is set below.
                 bWxRE = -1;

@@ -96,7 +96,7 @@ namespace App.Migration
                                                 // does not create duplicates.
                                                 if (existing.Name == name)
                                                 {
-                                                    ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.bsh(), name + Strings.bsi());
+                                                    ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.bsh(), name + Strings.bsi());
                                                     siteSubscriptionExists = true;
                                                     break;
                                                 }
@@ -134,7 +134,7 @@ namespace App.Migration
                                                         // workflow is logged and skipped. A subscription is
                                                         // never published with only some of its recorded
                                                         // references resolved.
-                                                        ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.bsj(), new object[]
+                                                        ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.bsj(), new object[]
                                                         {
                                                             Strings.bsk(),
                                                             workflow.ZB6zO,
@@ -167,7 +167,7 @@ namespace App.Migration
                                                     }
                                                     else
                                                     {
-                                                        ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.bsj(), new object[]
+                                                        ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.bsj(), new object[]
                                                         {
                                                             Strings.bsm(),
                                                             workflow.ZB6zO,
@@ -204,7 +204,7 @@ namespace App.Migration
                                             }
                                             catch (Exception ex)
                                             {
-                                                ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.bsj(), new object[]
+                                                ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.bsj(), new object[]
                                                 {
                                                     Strings.bsn(),
                                                     workflow.ZB6zO,
@@ -239,7 +239,7 @@ namespace App.Migration
                                                 {
                                                     if (existing.Name == name)
                                                     {
-                                                        ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.bso(), name + Strings.bsi());
+                                                        ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.bso(), name + Strings.bsi());
                                                         listSubscriptionExists = true;
                                                         break;
                                                     }
@@ -267,7 +267,7 @@ namespace App.Migration
                                                         }
                                                         else
                                                         {
-                                                            ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.bsj(), new object[]
+                                                            ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.bsj(), new object[]
                                                             {
                                                                 Strings.bsk(),
                                                                 workflow.ZB6zO,
@@ -294,7 +294,7 @@ namespace App.Migration
                                                         }
                                                         else
                                                         {
-                                                            ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.bsj(), new object[]
+                                                            ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.bsj(), new object[]
                                                             {
                                                                 Strings.bsm(),
                                                                 workflow.ZB6zO,
@@ -310,7 +310,7 @@ namespace App.Migration
                                                 // An exception in the check or the lookups is logged
                                                 // with siteName. The workflow is then skipped and
                                                 // nothing is published for it.
-                                                ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.bsp(), new object[]
+                                                ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.bsp(), new object[]
                                                 {
                                                     siteName,
                                                     ex.Message
@@ -348,7 +348,7 @@ namespace App.Migration
                                                 }
                                                 catch (Exception ex2)
                                                 {
-                                                    ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.bsj(), new object[]
+                                                    ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.bsj(), new object[]
                                                     {
                                                         Strings.bsr(),
                                                         workflow.ZB6zO,
@@ -358,7 +358,7 @@ namespace App.Migration
                                             }
                                             catch (Exception ex3)
                                             {
-                                                ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.bss(), new object[]
+                                                ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.bss(), new object[]
                                                 {
                                                     name,
                                                     ex3.Message
@@ -374,7 +374,7 @@ namespace App.Migration
                                 {
                                     // This catch is per workflow, so one failure does not stop the
                                     // others.
-                                    ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.bst(), new object[]
+                                    ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.bst(), new object[]
                                     {
                                         workflow.ZB6zO,
                                         ex5.Message
@@ -390,7 +390,7 @@ namespace App.Migration
                 // An exception outside the per-workflow handlers, such as creating the context or
                 // loading the manager, ends the whole loop. The remaining workflows are not
                 // subscribed.
-                ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.bsj(), ex6.Message);
+                ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.bsj(), ex6.Message);
             }
             return result;
         }
@@ -496,7 +496,7 @@ namespace App.Migration
                                         // A failure at any step is logged and the loop goes on
                                         // with the next workflow. If the delete was committed but
                                         // the save failed, the definition stays deleted.
-                                        ExportLogger.eWkNW().WriteToLog(Strings.bng(), Strings.bsf(), new object[]
+                                        ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bng(), Strings.bsf(), new object[]
                                         {
                                             Strings.bsg(),
                                             ex.Message
@@ -512,7 +512,7 @@ namespace App.Migration
             {
                 // An exception outside the inner handler, such as creating the context or loading
                 // the manager, ends the loop. The remaining workflows are not deployed.
-                ExportLogger.eWkNW().WriteToLog(Strings.bng(), Strings.bsf(), ex2.Message);
+                ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bng(), Strings.bsf(), ex2.Message);
             }
         }
     }

@@ -108,7 +108,7 @@ Partial Public Class LookupPage
                 StatusLabel.Text = ""
                 LoadLookupData()
             Catch ex As Exception
-                Logging.LogHost.eWkNW().WriteToLog(MessageText.bkw(), MessageText.bmk(), ex.Message)
+                Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bkw(), MessageText.bmk(), ex.Message)
             End Try
         End If
     End Sub
@@ -134,7 +134,7 @@ Partial Public Class LookupPage
             End If
 
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
             __n74a2824bde629e3a1bc280b5(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ClearData()
         Finally
@@ -238,7 +238,7 @@ Partial Public Class LookupPage
                 End If
             End If
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bii(), MessageText.bbl(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bii(), MessageText.bbl(), ex.Message)
         Finally
             ' Always runs, so the redraw call with IntPtr.Zero and the base Load follow even a
             ' failed load.
@@ -264,11 +264,11 @@ Partial Public Class LookupPage
                         Next
                 End Select
             Catch ex As Exception
-                Logging.LogHost.eWkNW().WriteToLog(MessageText.blq(), MessageText.bbl(), ex.Message)
+                Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blq(), MessageText.bbl(), ex.Message)
             End Try
 
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.blq(), MessageText.bbl(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blq(), MessageText.bbl(), ex.Message)
         Finally
             ' MyBase.Load also runs here, so a Load that reads a file calls it twice.
             MyBase.Load()
@@ -280,14 +280,14 @@ Partial Public Class LookupPage
         Try
             Me.Refresh()
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.blq(), MessageText.bmj(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blq(), MessageText.bmj(), ex.Message)
         End Try
     End Sub
 
     Private Sub LoadMetadata(ByVal isFromFile As Boolean)
         Try
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.blq(), MessageText.bmi(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blq(), MessageText.bmi(), ex.Message)
         End Try
     End Sub
 
@@ -305,7 +305,7 @@ Partial Public Class LookupPage
                 cb.SelectedIndex = _position
             End If
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bmg(), MessageText.bmh(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bmg(), MessageText.bmh(), ex.Message)
         End Try
     End Sub
 
@@ -416,7 +416,7 @@ Partial Public Class LookupPage
                 taskSettings.Metadata.ItemAction = ItemActionOptions.DeleteItem
                 taskSettings.Metadata.ActionColumn = ""
             Else
-                Logging.LogHost.eWkNW().WriteToLog(MessageText.bii(), MessageText.bij(), MessageText.bma())
+                Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bii(), MessageText.bij(), MessageText.bma())
             End If
             ' Mirrors the mapping in Load: None is Overwrite, Append is PreserveExistingValue and
             ' Replace is CreateMultipleVersion, which is also what Load falls back to for any
@@ -429,7 +429,7 @@ Partial Public Class LookupPage
                 taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.CreateMultipleVersion
             End If
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bii(), MessageText.bij(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bii(), MessageText.bij(), ex.Message)
         Finally
             ' Runs even if saving failed, so the navigator is always marked dirty and the base
             ' save always runs.
@@ -440,7 +440,7 @@ Partial Public Class LookupPage
     Public Sub CommitSettings()
         Try
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.blq(), MessageText.blr(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blq(), MessageText.blr(), ex.Message)
         Finally
             Navigator.IsDirty = True
         End Try
@@ -451,7 +451,7 @@ Partial Public Class LookupPage
         Try
             SheetBox.Items.AddRange(AppHost.SheetReader.__n27855e2fed64a8b1ecc96c58(FilePathBox.Text).ToArray())
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.blo(), MessageText.blp(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.blo(), MessageText.blp(), ex.Message)
         End Try
     End Sub
 
@@ -498,7 +498,7 @@ Partial Public Class LookupPage
                         Try
                             AddColumnNames(column.ColumnName)
                         Catch ex As Exception
-                            Logging.LogHost.eWkNW().WriteToLog(MessageText.bii(), MessageText.blm(), New Object() {MessageText.bln(), ex.Message})
+                            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bii(), MessageText.blm(), New Object() {MessageText.bln(), ex.Message})
                         End Try
                     Next
                     ClearDropDowns()
@@ -511,7 +511,7 @@ Partial Public Class LookupPage
             Me.Refresh()
             IsDirty = True
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bii(), MessageText.blm(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bii(), MessageText.blm(), ex.Message)
         End Try
     End Sub
 
@@ -530,7 +530,7 @@ Partial Public Class LookupPage
                 FilePathBox.Text = taskSettings.Lookup.MetadataFile
             End If
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bii(), MessageText.blk(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bii(), MessageText.blk(), ex.Message)
         Finally
             suppressEvents = False
         End Try
@@ -607,7 +607,7 @@ Partial Public Class LookupPage
                 Process.Start(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blg())
             End If
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
         Finally
             If resourceStream IsNot Nothing Then
                 resourceStream.Close()
@@ -654,7 +654,7 @@ Partial Public Class LookupPage
                 Process.Start(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blc())
             End If
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.ble(), ex)
         Finally
             If resourceStream IsNot Nothing Then
                 resourceStream.Close()
@@ -732,7 +732,7 @@ Partial Public Class LookupPage
             End If
 
         Catch ex As Exception
-            Logging.LogHost.eWkNW().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
             __n74a2824bde629e3a1bc280b5(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ' ClearData empties the path, which also disables the sheet panel through
             ' FilePathBox_TextChanged.

@@ -233,7 +233,7 @@ Public Class TemplateSelectionPage
         Catch objError As Exception
             ' Errors are logged and not rethrown, so the page still loads with whatever selections
             ' were already made.
-            Logging.LogHost.eWkNW().WriteToLog(UiStrings.bii(), UiStrings.bbl(), objError.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(UiStrings.bii(), UiStrings.bbl(), objError.Message)
         Finally
             AppHost.WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
             MyBase.Load()
@@ -297,7 +297,7 @@ Public Class TemplateSelectionPage
 
         Catch objError As Exception
 
-            Logging.LogHost.eWkNW().WriteToLog(UiStrings.bii(), UiStrings.bij(), objError.Message)
+            Logging.LogHost.GetErrorLogWriter().WriteToLog(UiStrings.bii(), UiStrings.bij(), objError.Message)
 
         Finally
             ' The navigator is marked dirty and the base save runs even when saving the fields
@@ -400,14 +400,14 @@ Public Class TemplateSelectionPage
                             ' Failure to create the defaults is logged with UiStrings.bib(),
                             ' separately from a listing failure (UiStrings.bic()), and the list
                             ' built so far is kept.
-                            Logging.LogHost.eWkNW().WriteToLog(UiStrings.bia(), UiStrings.bib(), objex.Message)
+                            Logging.LogHost.GetErrorLogWriter().WriteToLog(UiStrings.bia(), UiStrings.bib(), objex.Message)
                         End Try
 
                     End If
 
                 Catch objError As Exception
 
-                    Logging.LogHost.eWkNW().WriteToLog(UiStrings.bia(), UiStrings.bic(), objError.Message)
+                    Logging.LogHost.GetErrorLogWriter().WriteToLog(UiStrings.bia(), UiStrings.bic(), objError.Message)
 
                 Finally
                     _taskRunner.__n31a2719482419b0b956ec4ca(False)
@@ -476,7 +476,7 @@ Public Class TemplateSelectionPage
                         End If
                     End If
                 Catch objError As Exception
-                    Logging.LogHost.eWkNW().WriteToLog(UiStrings.bia(), UiStrings.bic(), objError.Message)
+                    Logging.LogHost.GetErrorLogWriter().WriteToLog(UiStrings.bia(), UiStrings.bic(), objError.Message)
                 Finally
                     ' Every list is reset to the placeholder at index 0, even after a listing
                     ' error. Because the index changes from -1 after Clear, ControlsChangedCustom

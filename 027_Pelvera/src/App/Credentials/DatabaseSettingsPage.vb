@@ -261,7 +261,7 @@ Partial Friend Class DatabaseSettingsPage
 
         Catch ex As Exception
 
-            LoggerProvider.LogManager.eWkNW().WriteToLog(Global.App.Wizard.Strings2.ekj(), Global.App.Wizard.Strings2.eal(), ex.Message)
+            LoggerProvider.LogManager.GetErrorLogWriter().WriteToLog(Global.App.Wizard.Strings2.ekj(), Global.App.Wizard.Strings2.eal(), ex.Message)
 
         End Try
 

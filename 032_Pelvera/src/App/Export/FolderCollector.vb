@@ -98,7 +98,7 @@ Namespace App.Export
                     Depth = currentList.aTHRC
                     opened = True
                 Else
-                    MessageBox.Show(i.ResourceText.dvk(), AppLogger.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show(i.ResourceText.dvk(), AppLogger.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
 
             Catch ex As f.RemoteException
@@ -113,12 +113,12 @@ Namespace App.Export
                 End If
             Catch wex As System.Net.WebException
                 Me.errorMessageValue = wex.Message
-                MessageBox.Show(wex.Message, AppLogger.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                AppLogger.eWkNW().WriteToLog(i.ResourceText.dvl(), i.ResourceText.dvm(), wex.Message)
+                MessageBox.Show(wex.Message, AppLogger.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppLogger.GetErrorLogWriter().WriteToLog(i.ResourceText.dvl(), i.ResourceText.dvm(), wex.Message)
             Catch ex As Exception
                 Me.errorMessageValue = ex.Message
-                MessageBox.Show(ex.Message, AppLogger.eWkNW().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                AppLogger.eWkNW().WriteToLog(i.ResourceText.dvl(), i.ResourceText.dvm(), ex.Message)
+                MessageBox.Show(ex.Message, AppLogger.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppLogger.GetErrorLogWriter().WriteToLog(i.ResourceText.dvl(), i.ResourceText.dvm(), ex.Message)
             Finally
                 ' This runs on success too, so the context lasts only for this call. The
                 ' collectors queued by CollectContent copy it in their constructors, which run
@@ -167,7 +167,7 @@ Namespace App.Export
                     End If
                 Next
             Catch ex As Exception
-                AppLogger.eWkNW().WriteToLog(i.ResourceText.dvi(), i.ResourceText.dvj(), ex.Message)
+                AppLogger.GetErrorLogWriter().WriteToLog(i.ResourceText.dvi(), i.ResourceText.dvj(), ex.Message)
             End Try
 
             Return fieldName
@@ -323,7 +323,7 @@ Namespace App.Export
                         ownerCollector.manager.ZYKeJ(RequestType.CollectFolderContent)
                     End If
                 Catch ex As Exception
-                    AppLogger.eWkNW().WriteToLog(i.ResourceText.dve(), i.ResourceText.dvf(), ex.Message)
+                    AppLogger.GetErrorLogWriter().WriteToLog(i.ResourceText.dve(), i.ResourceText.dvf(), ex.Message)
                 Finally
                     ' The folder is disposed after every result, whatever the outcome. Only its
                     ' address string is passed on to ItemCollected.
@@ -459,7 +459,7 @@ Namespace App.Export
                         ownerCollector.siteContext.oaEI1.ZYKeJ(RequestType.CollectFilesOnly)
                     End If
                 Catch ex As Exception
-                    AppLogger.eWkNW().WriteToLog(i.ResourceText.cac(), i.ResourceText.dvb(), ex.Message)
+                    AppLogger.GetErrorLogWriter().WriteToLog(i.ResourceText.cac(), i.ResourceText.dvb(), ex.Message)
                 Finally
                     If fileItem IsNot Nothing Then
                         fileItem.Dispose()

@@ -30,7 +30,7 @@ namespace  App.Serialization
                     }
                 }
             }
-            catch (Exception ex) { Diagnostics.LogManager.eWkNW().WriteToLog("ConfigurationManager", "Serialize", "Serializing configuration", filepath, ex.Message); }
+            catch (Exception ex) { Diagnostics.LogManager.GetErrorLogWriter().WriteToLog("ConfigurationManager", "Serialize", "Serializing configuration", filepath, ex.Message); }
         }
         //Deserializes the configuration information from the XML file
         public static void LoadConfiguration()
@@ -54,11 +54,11 @@ namespace  App.Serialization
                             Settings = (Pelvera.XPlica.Configuration)_serializer.Deserialize(_fileStream);
                             _fileStream.Close();
                         }
-                        catch (Exception ex) { Diagnostics.LogManager.eWkNW().WriteToLog("ConfigurationManager", "Deserialize", filepath, ex.Message); }
+                        catch (Exception ex) { Diagnostics.LogManager.GetErrorLogWriter().WriteToLog("ConfigurationManager", "Deserialize", filepath, ex.Message); }
                     }
                 }
             }
-            catch (Exception ex) { Diagnostics.LogManager.eWkNW().WriteToLog("ConfigurationManager", "Deserialize", filepath, ex.Message); }
+            catch (Exception ex) { Diagnostics.LogManager.GetErrorLogWriter().WriteToLog("ConfigurationManager", "Deserialize", filepath, ex.Message); }
         }
     }
 }

@@ -29,7 +29,7 @@ namespace  App.Serialization
                     _stream.Close();
                 }
             }
-            catch (Exception ex) { Diagnostics.LogManager.eWkNW().WriteToLog("FileInfoFetcher", "DetectEncoding", ex.Message); }
+            catch (Exception ex) { Diagnostics.LogManager.GetErrorLogWriter().WriteToLog("FileInfoFetcher", "DetectEncoding", ex.Message); }
             return _encoding;
         }
         /// <summary>

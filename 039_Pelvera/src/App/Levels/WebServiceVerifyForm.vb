@@ -65,11 +65,11 @@ Partial Public Class WebServiceVerifyForm
                 isServiceValid = False
                 ' The user sees the wrapped exception's message, while the log gets the outer one.
                 error_message = exception.InnerException.Message
-                AppHost.eWkNW().WriteToLog(ResourceStrings.dqp(), ResourceStrings.dqr(), exception.Message)
+                AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dqp(), ResourceStrings.dqr(), exception.Message)
             Catch exception As Exception
                 isServiceValid = False
                 error_message = exception.Message
-                AppHost.eWkNW().WriteToLog(ResourceStrings.dqp(), ResourceStrings.dqr(), exception.Message)
+                AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dqp(), ResourceStrings.dqr(), exception.Message)
             End Try
         Finally
             ' Resets the task flag even when an exception escapes both catches.
@@ -165,7 +165,7 @@ Partial Public Class WebServiceVerifyForm
 
         Catch exception As Exception
             ' Failures here are only logged; the user gets no message.
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dqp(), ResourceStrings.dqq(), exception.Message)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dqp(), ResourceStrings.dqq(), exception.Message)
 
         End Try
     End Sub
@@ -201,7 +201,7 @@ Partial Public Class WebServiceVerifyForm
                 ComboBoxControl.SelectedIndex = itemIndex
             End If
         Catch ex As Exception
-            AppHost.eWkNW().WriteToLog(ResourceStrings.dqj(), ResourceStrings.bbm(), ex.Message)
+            AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dqj(), ResourceStrings.bbm(), ex.Message)
         End Try
 
     End Sub

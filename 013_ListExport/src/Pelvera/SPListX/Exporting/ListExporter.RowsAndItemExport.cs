@@ -213,7 +213,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (Exception ex)
                 {
                     this.gl = ex.Message;
-                    Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agr(), this.fz.Metadata.MetadataFileExportPath, ex.Message });
+                    Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agr(), this.fz.Metadata.MetadataFileExportPath, ex.Message });
                 }
 
             }
@@ -271,7 +271,7 @@ namespace Pelvera.SPListX.Exporting
            {
                // Failures are only logged, and a site row may already be written when the list row
                // fails.
-               Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agk(), ex.Message);
+               Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agk(), ex.Message);
            }
        }
        //loadOffsetMetaInformation
@@ -303,7 +303,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (Exception ex)
                         {
                             this.OpPMz = 1;
-                            Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agi(), ex.Message);
+                            Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agi(), ex.Message);
                         }
                         result = true;
                     }
@@ -319,7 +319,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agj(), ex.Message);
+                Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agj(), ex.Message);
             }
             return result;
         }
@@ -386,7 +386,7 @@ namespace Pelvera.SPListX.Exporting
                }
                catch (Exception ex)
                {
-                   Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agg(), ex.Message });
+                   Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agg(), ex.Message });
                }
                finally
                {
@@ -487,7 +487,7 @@ namespace Pelvera.SPListX.Exporting
            }
            catch (Exception ex)
            {
-               Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agc(), ex.Message);
+               Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agc(), ex.Message);
            }
            return t_requestHeader.ToString();
        }
@@ -504,7 +504,7 @@ namespace Pelvera.SPListX.Exporting
            }
            catch (Exception ex)
            {
-               Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.afw(), new object[] { p_encodedValue, ex.Message });
+               Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.afw(), new object[] { p_encodedValue, ex.Message });
                try
                {
                    t_FileDirRef = System.Web.HttpUtility.UrlDecode(p_encodedValue);
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
                                             this.bWxRE = -7;
                                             this.xmw2z = b.ar.afr();
                                             this.ec = b.ar.afn();
-                                            Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afs(), b.ar.afr());
+                                            Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afs(), b.ar.afr());
                                             return;
                                         }
                                     }
@@ -729,7 +729,7 @@ namespace Pelvera.SPListX.Exporting
                                         // A failure in one version is logged and the loop goes on
                                         // to the next. The finally still reports it when gu was
                                         // set.
-                                        Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afs(), ex.Message);
+                                        Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afs(), ex.Message);
                                     }
                                     finally
                                     {
@@ -855,7 +855,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (Exception ex)
                             {
-                                Log.eWkNW().WriteToLog(b.ar.us(), b.ar.aft(), ex.Message);
+                                Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aft(), ex.Message);
                             }
 
                         }
@@ -887,7 +887,7 @@ namespace Pelvera.SPListX.Exporting
                     this.bWxRE = -7;
                     this.xmw2z = ex.Message;
                     this.ec = b.ar.afn();
-                    Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afu(), ex.Message);
+                    Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afu(), ex.Message);
                 }
                 finally
                 {
@@ -907,7 +907,7 @@ namespace Pelvera.SPListX.Exporting
                 this.bWxRE = -7;
                 this.xmw2z = ex.Message;
                 this.ec = b.ar.afn();
-                Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afv(), ex.Message);
+                Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afv(), ex.Message);
             }
             finally
             {
@@ -1007,7 +1007,7 @@ namespace Pelvera.SPListX.Exporting
                bWxRE = -7;
                xmw2z = ex.Message;
                ec = b.ar.afn();
-               Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afo(), ex.Message);
+               Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afo(), ex.Message);
            }
            return result;
        }

@@ -97,7 +97,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.us(), b.ar.akc(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.akc(), exc.Message);
             }
         }
 
@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajy(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajy(), exc.Message);
             }
         }
 
@@ -432,7 +432,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception exc)
                     {
-                        Logger.eWkNW().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
+                        Logger.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
                         searchResultRow = null;
                     }
 
@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (Exception exc)
                             {
-                                Logger.eWkNW().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
+                                Logger.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
                                 searchResultRow = null;
                             }
                         }
@@ -587,7 +587,7 @@ namespace Pelvera.SPListX.Exporting
                                     catch (Exception exc)
                                     {
                                         flag = true;
-                                        Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.agr(), gc, exc.Message);
+                                        Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.agr(), gc, exc.Message);
                                         bWxRE = -2;
                                         xmw2z = exc.Message;
                                         ec = b.ar.wd();
@@ -980,13 +980,13 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.aju());
+                                    Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.aju());
                                 }
                             }                            
                         }
                         catch (Exception exc)
                         {
-                            Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajv(), exc.Message, KSsPu);
+                            Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajv(), exc.Message, KSsPu);
                         }
                         // fo is set back once the item is done and progress is refreshed, even
                         // when the item threw.
@@ -1030,7 +1030,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.aja(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aja(), exc.Message);
             }
             finally
             {
@@ -1088,7 +1088,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.aix(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aix(), exc.Message);
             }
 
             return eventTitle;            

@@ -111,7 +111,7 @@ Friend Class ContentTypePage
                     SetActiveMetadataColumn(FileNameCombo, metadata.FileContentType)
             End Select
         Catch ex As Exception
-            ApplicationServices.AppHost.eWkNW().WriteToLog("", ResourceStrings.bal(), ex.Message)
+            ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog("", ResourceStrings.bal(), ex.Message)
         Finally
             ' Runs even when reading the settings fails, so the base page always finishes loading;
             ' the error is only logged.
@@ -158,7 +158,7 @@ Friend Class ContentTypePage
             End If
 
         Catch ex As Exception
-            ApplicationServices.AppHost.eWkNW().WriteToLog(ResourceStrings.byu(), ResourceStrings.bby(), ex.Message)
+            ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.byu(), ResourceStrings.bby(), ex.Message)
         Finally
 
         End Try
@@ -203,7 +203,7 @@ Friend Class ContentTypePage
                 End Select
             End If
         Catch ex As Exception
-            ApplicationServices.AppHost.eWkNW().WriteToLog("", ResourceStrings.µ(), ex.Message)
+            ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog("", ResourceStrings.µ(), ex.Message)
         Finally
             ' Runs even if an assignment fails, so the base save always follows whatever was
             ' written.
@@ -298,7 +298,7 @@ Friend Class ContentTypePage
                 comboType.SelectedIndex = index
             End If
         Catch ex As Exception
-            ApplicationServices.AppHost.eWkNW().WriteToLog(ResourceStrings.byn(), ResourceStrings.bcc(), ex.Message)
+            ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.byn(), ResourceStrings.bcc(), ex.Message)
         End Try
     End Sub
     ''' <summary>

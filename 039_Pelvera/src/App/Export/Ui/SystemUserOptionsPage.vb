@@ -173,7 +173,7 @@ Friend Class SystemUserOptionsPage
                             SelectComboItem(FileModifiedByUserCombo, metadata.FileModifiedBy)
                     End Select
                 Catch e As Exception
-                    Global.ApplicationServices.AppHost.eWkNW().WriteToLog(ResourceStrings.bcb(), ResourceStrings.bcc(), e.Message)
+                    Global.ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.bcb(), ResourceStrings.bcc(), e.Message)
                 End Try
 
                 ' The saved value is used as an index into a combo with two items, so only 0 and 1
@@ -183,7 +183,7 @@ Friend Class SystemUserOptionsPage
             End If
 
         Catch ex As Exception
-            Global.ApplicationServices.AppHost.eWkNW().WriteToLog("", ResourceStrings.bal(), ex.Message)
+            Global.ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog("", ResourceStrings.bal(), ex.Message)
         Finally
             ' Kept in Finally so the base Load runs even when reading the settings failed.
             MyBase.Load()
@@ -243,7 +243,7 @@ Friend Class SystemUserOptionsPage
         Catch e As Exception
             ' An exception here is logged and the method falls through to return True, so
             ' navigation goes on.
-            Global.ApplicationServices.AppHost.eWkNW().WriteToLog(ResourceStrings.bbl(), ResourceStrings.bby(), e.Message)
+            Global.ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.bbl(), ResourceStrings.bby(), e.Message)
         End Try
 
         Return True
@@ -387,7 +387,7 @@ Friend Class SystemUserOptionsPage
             End If
 
         Catch ex As Exception
-            Global.ApplicationServices.AppHost.eWkNW().WriteToLog(ResourceStrings.bbl(), ResourceStrings.µ(), ex.Message)
+            Global.ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.bbl(), ResourceStrings.µ(), ex.Message)
         Finally
             ' Kept in Finally so the base Save runs even when storing a value failed.
             MyBase.Save()
@@ -699,7 +699,7 @@ Friend Class SystemUserOptionsPage
                 combo.SelectedIndex = k
             End If
         Catch ex As Exception
-            Global.ApplicationServices.AppHost.eWkNW().WriteToLog(ResourceStrings.bbl(), ResourceStrings.bbm(), ex.Message)
+            Global.ApplicationServices.AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.bbl(), ResourceStrings.bbm(), ex.Message)
         End Try
     End Sub
 
