@@ -98,7 +98,7 @@ namespace DocumentImport
 				}
 				if (ed != null)
 				{
-					ed.WriteLine(Resources.ResourceStrings.chi(), separator, ListValueSplitter.CsvFormatter.sfiqp(fc), ListValueSplitter.CsvFormatter.sfiqp(eu), ListValueSplitter.CsvFormatter.sfiqp(XPmaEZ), ListValueSplitter.CsvFormatter.sfiqp(currentPath) ,ListValueSplitter.CsvFormatter.sfiqp(fe.Replace(Resources.ResourceStrings.chj(),"")), ListValueSplitter.CsvFormatter.sfiqp(fd), ListValueSplitter.CsvFormatter.sfiqp(bWxRE), ListValueSplitter.CsvFormatter.sfiqp(xmw2z), ListValueSplitter.CsvFormatter.sfiqp(fb));
+					ed.WriteLine(Resources.ResourceStrings.chi(), separator, ListValueSplitter.CsvFormatter.sfiqp(fc), ListValueSplitter.CsvFormatter.sfiqp(eu), ListValueSplitter.CsvFormatter.sfiqp(XPmaEZ), ListValueSplitter.CsvFormatter.sfiqp(currentPath) ,ListValueSplitter.CsvFormatter.sfiqp(fe.Replace(Resources.ResourceStrings.chj(),"")), ListValueSplitter.CsvFormatter.sfiqp(fd), ListValueSplitter.CsvFormatter.sfiqp(ResultNumber), ListValueSplitter.CsvFormatter.sfiqp(ResultRemarks), ListValueSplitter.CsvFormatter.sfiqp(fb));
 					ed.Flush();
 				}
 			}
@@ -149,7 +149,7 @@ namespace DocumentImport
 			HFGYp = 0;
 			fo = ExportResult.Incomplete;
 
-			xmw2z = "";
+			ResultRemarks = "";
 			fb = "";
             
 			// The run's start time is taken here, so the reset marks the beginning of timing.

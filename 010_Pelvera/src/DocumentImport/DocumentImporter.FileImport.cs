@@ -191,9 +191,9 @@ namespace DocumentImport
                 // compared against throughout this file.
                 this.ez = (this.ZLQ3L != ResourceStrings.ª()) ? ResourceStrings.cqs() : ResourceStrings.cqt();
 
-                this.bWxRE = 0;
+                this.ResultNumber = 0;
 
-                this.xmw2z = "";
+                this.ResultRemarks = "";
 
                 this.fb = "";
 
@@ -286,13 +286,13 @@ namespace DocumentImport
                 {
                     if (MetaDataValidateStatus == MetadataRuleValidationResult.ErrorOccurred)
                     {
-                        this.bWxRE = -704;
+                        this.ResultNumber = -704;
                         this.fb = ResourceStrings.cpb();
-                        this.xmw2z = ErrorMessage;
+                        this.ResultRemarks = ErrorMessage;
                     }
                     else
                     {
-                        this.bWxRE = 20;
+                        this.ResultNumber = 20;
                         this.fb = ResourceStrings.crn();
                     }
                 }
@@ -301,9 +301,9 @@ namespace DocumentImport
                 // one set above.
                 if (!this.U8PaWZ)
                 {
-                    this.bWxRE = -705;
+                    this.ResultNumber = -705;
                     this.fb = ResourceStrings.cpd();
-                    this.xmw2z = this.hf;
+                    this.ResultRemarks = this.hf;
                 }
 
                 if (this.ubryP)
@@ -330,7 +330,7 @@ namespace DocumentImport
                 {
                     if (this.fb == "")
                     {
-                        this.bWxRE = -10;
+                        this.ResultNumber = -10;
                         this.fb = ResourceStrings.cpg();
                     }
                     else
@@ -351,8 +351,8 @@ namespace DocumentImport
                 {
                     if (!IsValidFileName(SourceFileData.FullUrl))
                     {
-                        this.bWxRE = -7;
-                        this.xmw2z = ResourceStrings.cpi();
+                        this.ResultNumber = -7;
+                        this.ResultRemarks = ResourceStrings.cpi();
                         this.fb = ResourceStrings.crr();
                     }
                 }
@@ -361,7 +361,7 @@ namespace DocumentImport
                 // kept.
                 if ((!this.HasNoPendingActions) && (this.fb == ""))
                 {
-                    this.bWxRE = -10;
+                    this.ResultNumber = -10;
                     this.fb = ResourceStrings.crs();
                 }
 
@@ -377,31 +377,31 @@ namespace DocumentImport
                             this.UpsertSummaryRow();
                         }
                         this.WriteRowToCsv(this.dt, this.MetadataValidationMessage);
-                        this.xmw2z = CombinePath(xmw2z, ResourceStrings.cnd() + this.MetadataValidationMessage);
+                        this.ResultRemarks = CombinePath(ResultRemarks, ResourceStrings.cnd() + this.MetadataValidationMessage);
                     }
-                    if ((this.cv == true) && (this.xmw2z != String.Empty) && (!this.xmw2z.EndsWith(ResourceStrings.ϋ())))
+                    if ((this.cv == true) && (this.ResultRemarks != String.Empty) && (!this.ResultRemarks.EndsWith(ResourceStrings.ϋ())))
                     {
-                        this.xmw2z += ResourceStrings.bxn();
+                        this.ResultRemarks += ResourceStrings.bxn();
                     }
                     if (this.cw == true)
                     {
-                        if ((this.xmw2z != String.Empty) && (!this.xmw2z.EndsWith(ResourceStrings.ϋ())))
+                        if ((this.ResultRemarks != String.Empty) && (!this.ResultRemarks.EndsWith(ResourceStrings.ϋ())))
                         {
-                            this.xmw2z += ResourceStrings.bxn();
+                            this.ResultRemarks += ResourceStrings.bxn();
                         }
-                        this.xmw2z += ResourceStrings.cne() + this.dq;
+                        this.ResultRemarks += ResourceStrings.cne() + this.dq;
                     }
                     if (this.approvalStatusError != "")
                     {
-                        this.xmw2z = CombinePath(xmw2z, ResourceStrings.cow() + this.approvalStatusError);
+                        this.ResultRemarks = CombinePath(ResultRemarks, ResourceStrings.cow() + this.approvalStatusError);
                     }
                     if (this.dr != "")
                     {
-                        this.xmw2z = CombinePath(xmw2z, this.dr);
+                        this.ResultRemarks = CombinePath(ResultRemarks, this.dr);
                     }
                     if (this.ds != "")
                     {
-                        this.xmw2z = CombinePath(xmw2z, this.ds);
+                        this.ResultRemarks = CombinePath(ResultRemarks, this.ds);
                     }
 
                     if (Iok3gZ)
@@ -417,7 +417,7 @@ namespace DocumentImport
                             }
                             else
                             {
-                                this.xmw2z = CombinePath(xmw2z, ResourceStrings.cot() + NetworkCredential.UserName + ResourceStrings.cou());
+                                this.ResultRemarks = CombinePath(ResultRemarks, ResourceStrings.cot() + NetworkCredential.UserName + ResourceStrings.cou());
                             }
                         }
                     }
@@ -427,7 +427,7 @@ namespace DocumentImport
                     this.CompletedProgressUnits += FileSize;
 
                     // The file action is decided only when no earlier check has set a result code.
-                    if (this.bWxRE == 0)
+                    if (this.ResultNumber == 0)
                     {
                         this.DecideFileAction(SourceFileData);
                     }
@@ -462,9 +462,9 @@ namespace DocumentImport
 
                 this.ez = (this.ZLQ3L != ResourceStrings.ª()) ? ResourceStrings.cru() : ResourceStrings.cru();
 
-                this.bWxRE = 0;
+                this.ResultNumber = 0;
 
-                this.xmw2z = "";
+                this.ResultRemarks = "";
 
                 this.fb = "";
 
@@ -524,18 +524,18 @@ namespace DocumentImport
                 {
                     if (this.cy)
                     {
-                        this.bWxRE = 3;
+                        this.ResultNumber = 3;
                         this.fb = ResourceStrings.crb();
                     }
                     else
                     {
-                        this.bWxRE = 1;
+                        this.ResultNumber = 1;
                         this.fb = ResourceStrings.crc();
                     }
                 }
                 else
                 {
-                    this.bWxRE = 1;
+                    this.ResultNumber = 1;
                     this.fb = ResourceStrings.crd();
                 }
             }
@@ -545,12 +545,12 @@ namespace DocumentImport
                 {
                     if (this.cy)
                     {
-                        this.bWxRE = 3;
+                        this.ResultNumber = 3;
                         this.fb = ResourceStrings.crb();
                     }
                     else
                     {
-                        this.bWxRE = 1;
+                        this.ResultNumber = 1;
                         this.fb = ResourceStrings.crc();
                     }
                 }
@@ -560,7 +560,7 @@ namespace DocumentImport
                     {
                         case ImportOptions.ExistingFileSettingsOptions.DontOverwrite:
                             {
-                                this.bWxRE = 2;
+                                this.ResultNumber = 2;
                                 this.fb = ResourceStrings.cra();
                                 this.fm++;
                                 this.WriteMainLogEntry();
@@ -572,19 +572,19 @@ namespace DocumentImport
                             {
                                 string CheckOutMessage = "";
                                 // The check-out message is built only when rolling back a
-                                // checked-out file fails. It is prefixed to xmw2z only if the next
+                                // checked-out file fails. It is prefixed to ResultRemarks only if the next
                                 // step also fails.
                                 if ((SourceFileData.IsCheckedOut) && (!this.TryRollbackFolder(SourceFileData)))
                                 {
-                                    CheckOutMessage = this.xmw2z + String.Format(ResourceStrings.cre(), SourceFileData.CheckedOutBy);
+                                    CheckOutMessage = this.ResultRemarks + String.Format(ResourceStrings.cre(), SourceFileData.CheckedOutBy);
                                 }
                                 if (!this.TryUndoFolder(SourceFileData))
                                 {
-                                    this.bWxRE = -3;
+                                    this.ResultNumber = -3;
                                     this.fb = ResourceStrings.crf();
                                     if (CheckOutMessage != "")
                                     {
-                                        this.xmw2z = CheckOutMessage + ResourceStrings.bxn() + this.xmw2z;
+                                        this.ResultRemarks = CheckOutMessage + ResourceStrings.bxn() + this.ResultRemarks;
                                     }
                                     this.WriteMainLogEntry();
                                     this.CompletedProgressUnits += FileSize;
@@ -598,7 +598,7 @@ namespace DocumentImport
                                     this.cy = true;
                                     SourceFileData.ResetStatus();
                                     this.cx = false;
-                                    this.bWxRE = 3;
+                                    this.ResultNumber = 3;
                                     this.fb = ResourceStrings.crb();
                                 }
                             }
@@ -617,13 +617,13 @@ namespace DocumentImport
                                     {
                                         SourceFileData.ResetStatus();
                                         this.cx = false;
-                                        this.bWxRE = 3;
+                                        this.ResultNumber = 3;
                                         this.fb = ResourceStrings.crg();
                                     }
                                 }
                                 else
                                 {
-                                    this.bWxRE = 2;
+                                    this.ResultNumber = 2;
                                     this.fb = ResourceStrings.cra();
                                     this.fm++;
                                     this.WriteMainLogEntry();
@@ -647,7 +647,7 @@ namespace DocumentImport
                                             {
                                                 case ImportOptions.CheckedOutUserOptions.LeaveAsIs:
                                                     {
-                                                        this.bWxRE = 2;
+                                                        this.ResultNumber = 2;
 
                                                         if (AppConfig2.__n092b58ae8835945738faf618() == ResourceStrings.ª())
                                                         {
@@ -666,7 +666,7 @@ namespace DocumentImport
                                                 case ImportOptions.CheckedOutUserOptions.Overwrite:
                                                     if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
                                                     {
-                                                        this.bWxRE = 3;
+                                                        this.ResultNumber = 3;
                                                         this.fb = ResourceStrings.crj();
                                                     }
                                                     break;
@@ -675,7 +675,7 @@ namespace DocumentImport
                                                     // is logged with code -4 and not imported.
                                                     if (!this.TrySetFolderPermissions(SourceFileData))
                                                     {
-                                                        this.bWxRE = -4;
+                                                        this.ResultNumber = -4;
                                                         this.fb = ResourceStrings.crk();
                                                         this.WriteMainLogEntry();
                                                         this.CompletedProgressUnits += FileSize;
@@ -685,7 +685,7 @@ namespace DocumentImport
                                                     SourceFileData.ResetStatus();
                                                     if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
                                                     {
-                                                        this.bWxRE = 1;
+                                                        this.ResultNumber = 1;
                                                         this.fb = ResourceStrings.crh();
                                                     }
                                                     break;
@@ -697,14 +697,14 @@ namespace DocumentImport
                                         {
                                             if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
                                             {
-                                                this.bWxRE = 1;
+                                                this.ResultNumber = 1;
                                                 this.fb = ResourceStrings.crh();
                                             }
                                         }
                                     }
                                     else
                                     {
-                                        this.bWxRE = -2;
+                                        this.ResultNumber = -2;
                                         this.fb = ResourceStrings.crl();
                                         this.fm++;
                                         this.WriteMainLogEntry();
@@ -719,7 +719,7 @@ namespace DocumentImport
                                     {
                                         if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
                                         {
-                                            this.bWxRE = 1;
+                                            this.ResultNumber = 1;
                                             this.fb = ResourceStrings.crh();
                                         }
                                     }
@@ -729,7 +729,7 @@ namespace DocumentImport
                                         {
                                             case ImportOptions.CheckedOutUserOptions.LeaveAsIs:
                                                 {
-                                                    this.bWxRE = 2;
+                                                    this.ResultNumber = 2;
 
                                                     if (AppConfig2.__n092b58ae8835945738faf618() == ResourceStrings.ª())
                                                     {
@@ -749,14 +749,14 @@ namespace DocumentImport
                                             case ImportOptions.CheckedOutUserOptions.Overwrite:
                                                 if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
                                                 {
-                                                    this.bWxRE = 3;
+                                                    this.ResultNumber = 3;
                                                     this.fb = ResourceStrings.crj();
                                                 }
                                                 break;
                                             case ImportOptions.CheckedOutUserOptions.CheckIn:
                                                 if (!this.TrySetFolderPermissions(SourceFileData))
                                                 {
-                                                    this.bWxRE = -4;
+                                                    this.ResultNumber = -4;
                                                     this.fb = ResourceStrings.crk();
                                                     this.WriteMainLogEntry();
                                                     this.CompletedProgressUnits += FileSize;
@@ -766,7 +766,7 @@ namespace DocumentImport
                                                 SourceFileData.ResetStatus();
                                                 if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
                                                 {
-                                                    this.bWxRE = 1;
+                                                    this.ResultNumber = 1;
                                                     this.fb = ResourceStrings.crh();
                                                 }
                                                 break;
@@ -789,7 +789,7 @@ namespace DocumentImport
             // this check runs before.
             if ((SourceFileData.Exists) && (AppConfig2.CheckInSettings.czp == ImportOptions.ExistingFileSettingsOptions.DontOverwrite))
             {
-                this.bWxRE = 2;
+                this.ResultNumber = 2;
                 this.fb = ResourceStrings.cra();
                 this.fm++;
                 this.WriteMainLogEntry();
@@ -851,7 +851,7 @@ namespace DocumentImport
                                 {
                                     if (this.cq == true)
                                     {
-                                        this.bWxRE = -10;
+                                        this.ResultNumber = -10;
                                         this.fb = ResourceStrings.cqw();
                                     }
                                     else
@@ -891,7 +891,7 @@ namespace DocumentImport
 
                                         if (Status)
                                         {
-                                            this.bWxRE = 1;
+                                            this.ResultNumber = 1;
                                             this.fh += this.cz;
                                             this.NNjy9 = this.NNjy9 + 1;
                                         }
@@ -962,22 +962,22 @@ namespace DocumentImport
                             else
                             {
                                 Status = false;
-                                this.bWxRE = -20;
+                                this.ResultNumber = -20;
                                 this.fb = ResourceStrings.cqx();
                             }
                         }
                         else
                         {
                             Status = false;
-                            this.bWxRE = -21;
+                            this.ResultNumber = -21;
                             this.fb = ResourceStrings.cqy();
                         }
                     }
                     catch (System.Exception Ex)
                     {
                         Status = false;
-                        this.bWxRE = -7;
-                        this.xmw2z = Ex.Message;
+                        this.ResultNumber = -7;
+                        this.ResultRemarks = Ex.Message;
                         this.fb = ResourceStrings.cqj();
                         Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.blr(), ResourceStrings.cqz(), Ex.Message);
                     }
@@ -995,39 +995,39 @@ namespace DocumentImport
                                 this.gn = true;
                                 this.UpsertSummaryRow();
                             }
-                            if ((this.xmw2z != String.Empty) && (!this.xmw2z.EndsWith(ResourceStrings.ϋ())))
+                            if ((this.ResultRemarks != String.Empty) && (!this.ResultRemarks.EndsWith(ResourceStrings.ϋ())))
                             {
-                                this.xmw2z += ResourceStrings.bxn();
+                                this.ResultRemarks += ResourceStrings.bxn();
                             }
                             // Unlike the similar block in ProcessFile, this appends the text
                             // directly and writes the CSV row after the message has been built.
-                            this.xmw2z += ResourceStrings.cnd() + this.MetadataValidationMessage;
+                            this.ResultRemarks += ResourceStrings.cnd() + this.MetadataValidationMessage;
                             this.WriteRowToCsv(this.dt, this.MetadataValidationMessage);
                         }
 
-                        if ((this.cv == true) && (this.xmw2z != String.Empty) && (!this.xmw2z.EndsWith(ResourceStrings.ϋ())))
+                        if ((this.cv == true) && (this.ResultRemarks != String.Empty) && (!this.ResultRemarks.EndsWith(ResourceStrings.ϋ())))
                         {
-                            this.xmw2z += ResourceStrings.bxn();
+                            this.ResultRemarks += ResourceStrings.bxn();
                         }
                         if (this.cw == true)
                         {
-                            if ((this.xmw2z != String.Empty) && (!this.xmw2z.EndsWith(ResourceStrings.ϋ())))
+                            if ((this.ResultRemarks != String.Empty) && (!this.ResultRemarks.EndsWith(ResourceStrings.ϋ())))
                             {
-                                this.xmw2z += ResourceStrings.bxn();
+                                this.ResultRemarks += ResourceStrings.bxn();
                             }
-                            this.xmw2z += ResourceStrings.cne() + this.dq;
+                            this.ResultRemarks += ResourceStrings.cne() + this.dq;
                         }
                         if (this.approvalStatusError != "")
                         {
-                            this.xmw2z = CombinePath(xmw2z, ResourceStrings.cow() + this.approvalStatusError);
+                            this.ResultRemarks = CombinePath(ResultRemarks, ResourceStrings.cow() + this.approvalStatusError);
                         }
                         if (this.dr != "")
                         {
-                            this.xmw2z = CombinePath(xmw2z, ResourceStrings.cnf() + this.dr);
+                            this.ResultRemarks = CombinePath(ResultRemarks, ResourceStrings.cnf() + this.dr);
                         }
                         if (this.ds != "")
                         {
-                            this.xmw2z = CombinePath(xmw2z, ResourceStrings.cng() + this.ds);
+                            this.ResultRemarks = CombinePath(ResultRemarks, ResourceStrings.cng() + this.ds);
                         }
 
                         this.WriteMainLogEntry();
@@ -1066,10 +1066,10 @@ namespace DocumentImport
             // set. In every other case it returns true and leaves the outcome fields alone.
             if (bOaGt && (RowId > 0) && (SourceFileData.Exists) && (SourceFileData.IsCheckedOut))
             {
-                // xmw2z and fb are saved here and restored in the finally, so the calls below
+                // ResultRemarks and fb are saved here and restored in the finally, so the calls below
                 // cannot overwrite the file's message and result text. Only the code -14 survives
                 // a failure.
-                String TempItg8Message = this.xmw2z;
+                String TempItg8Message = this.ResultRemarks;
                 String TempAfter80Message = this.fb;
                 double ExistingVersion = 0;
 
@@ -1091,10 +1091,10 @@ namespace DocumentImport
                     SourceFileData.ResetStatus();
                     if (!Status)
                     {
-                        // On failure, the current xmw2z is folded into MetadataValidationMessage before the finally
-                        // restores xmw2z. ubryP is set so the combined text reaches the CSV
+                        // On failure, the current ResultRemarks is folded into MetadataValidationMessage before the finally
+                        // restores ResultRemarks. ubryP is set so the combined text reaches the CSV
                         // report.
-                        this.MetadataValidationMessage = CombinePath(MetadataValidationMessage, xmw2z);
+                        this.MetadataValidationMessage = CombinePath(MetadataValidationMessage, ResultRemarks);
                         this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
 
                         // cn holds the result of the earlier preparation step in
@@ -1117,11 +1117,11 @@ namespace DocumentImport
                 }
                 finally
                 {
-                    this.xmw2z = TempItg8Message;
+                    this.ResultRemarks = TempItg8Message;
                     this.fb = TempAfter80Message;
                     if (!Status)
                     {
-                        this.bWxRE = -14;
+                        this.ResultNumber = -14;
                     }
                 }
             }
@@ -1149,8 +1149,8 @@ namespace DocumentImport
                 }
                 // Clears the result fields from the import entry so that a failure is logged as
                 // its own entry.
-                this.bWxRE = 0;
-                this.xmw2z = "";
+                this.ResultNumber = 0;
+                this.ResultRemarks = "";
                 this.fb = "";
                 switch (AppConfig2.CheckInSettings.czq)
                 {
@@ -1182,7 +1182,7 @@ namespace DocumentImport
             {
                 if (!Status)
                 {
-                    this.bWxRE = -6;
+                    this.ResultNumber = -6;
                     this.WriteMainLogEntry();
                 }
             }

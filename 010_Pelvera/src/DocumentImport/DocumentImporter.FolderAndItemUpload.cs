@@ -151,8 +151,8 @@ namespace DocumentImport {
             fa = folderItem.DisplayUrl;
             // The log fields are reset here for each folder, so values from the previous item do
             // not leak into this row.
-            bWxRE = 0;
-            xmw2z = "";
+            ResultNumber = 0;
+            ResultRemarks = "";
             fb = "";
             fd = Resources.ResourceStrings.ati();
             fe = Resources.ResourceStrings.ati();
@@ -192,7 +192,7 @@ namespace DocumentImport {
                             else
                             {
                                 targetFolderPath = targetPath;
-                                bWxRE = -1;
+                                ResultNumber = -1;
                                 fb = Resources.ResourceStrings.bxi();
                             }
                             // The record is saved whether the remote call succeeded or not.
@@ -277,7 +277,7 @@ namespace DocumentImport {
                         // Status codes seen in this method: 1 is success, -1 is a folder failure,
                         // -11 a file failure, -12 a subfolder failure and -800 a version-info
                         // failure.
-                        bWxRE = 1;
+                        ResultNumber = 1;
                         if (isRemote)
                         {
                             if (isLocked)
@@ -369,7 +369,7 @@ namespace DocumentImport {
                                         }
                                         if (errorText != string.Empty)
                                         {
-                                            xmw2z = CombinePath(errorText, xmw2z);
+                                            ResultRemarks = CombinePath(errorText, ResultRemarks);
                                         }
                                     }
                                 }
@@ -389,7 +389,7 @@ namespace DocumentImport {
                             }
                             else
                             {
-                                xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cot(), credential.UserName, Resources.ResourceStrings.cou()));
+                                ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cot(), credential.UserName, Resources.ResourceStrings.cou()));
                             }
                         }
                         // Folder metadata is applied on every successful path, even when the
@@ -398,11 +398,11 @@ namespace DocumentImport {
                     }
                     else if (!isRemote)
                     {
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         fb = Resources.ResourceStrings.cov();
                         if (errorText != string.Empty)
                         {
-                            xmw2z = CombinePath(errorText, xmw2z);
+                            ResultRemarks = CombinePath(errorText, ResultRemarks);
                         }
                     }
                     if (ubryP)
@@ -415,29 +415,29 @@ namespace DocumentImport {
                             UpsertSummaryRow();
                         }
                         WriteRowToCsv(dt, MetadataValidationMessage);
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cnd(), MetadataValidationMessage));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cnd(), MetadataValidationMessage));
                     }
                     if (cw)
                     {
                         // Adds a separator first when the message does not already end with the ϋ
                         // string.
-                        if (xmw2z != string.Empty && !xmw2z.EndsWith(Resources.ResourceStrings.ϋ()))
+                        if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(Resources.ResourceStrings.ϋ()))
                         {
-                            xmw2z += Resources.ResourceStrings.bxn();
+                            ResultRemarks += Resources.ResourceStrings.bxn();
                         }
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cne(), dq);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cne(), dq);
                     }
                     if (approvalStatusError != "")
                     {
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cow(), approvalStatusError));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cow(), approvalStatusError));
                     }
                     if (dr != "")
                     {
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cnf(), dr));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cnf(), dr));
                     }
                     if (ds != "")
                     {
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cng(), ds));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cng(), ds));
                     }
                     WriteMainLogEntry();
                 }
@@ -617,9 +617,9 @@ namespace DocumentImport {
                             catch (global::System.Exception ex)
                             {
                                 result = false;
-                                bWxRE = -11;
+                                ResultNumber = -11;
                                 fb = Resources.ResourceStrings.cox();
-                                xmw2z = ex.Message;
+                                ResultRemarks = ex.Message;
                                 Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.coy(), ex.Message);
                             }
                             finally
@@ -699,7 +699,7 @@ namespace DocumentImport {
                             catch (global::System.Exception ex)
                             {
                                 result = false;
-                                bWxRE = -12;
+                                ResultNumber = -12;
                                 if (isRemote)
                                 {
                                     fb = Resources.ResourceStrings.cpa();
@@ -708,7 +708,7 @@ namespace DocumentImport {
                                 {
                                     fb = Resources.ResourceStrings.cov();
                                 }
-                                xmw2z = ex.Message;
+                                ResultRemarks = ex.Message;
                                 Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.bsu(), ex.Message);
                             }
                             finally
@@ -749,7 +749,7 @@ namespace DocumentImport {
                     // passed to Rename.
                     if (folderName.Contains(Resources.ResourceStrings.Ρ()))
                     {
-                        xmw2z = CombinePath(string.Concat(Resources.ResourceStrings.cog(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.coh()), xmw2z);
+                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.cog(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.coh()), ResultRemarks);
                     }
                     else
                     {
@@ -782,7 +782,7 @@ namespace DocumentImport {
                     fb = string.Concat(Resources.ResourceStrings.coj(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
                     if (errorText != string.Empty)
                     {
-                        xmw2z = CombinePath(xmw2z, errorText);
+                        ResultRemarks = CombinePath(ResultRemarks, errorText);
                     }
                 }
             }
@@ -805,7 +805,7 @@ namespace DocumentImport {
                     // renamed.
                     if (folderName.Contains(Resources.ResourceStrings.Ρ()))
                     {
-                        xmw2z = CombinePath(string.Concat(Resources.ResourceStrings.coc(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.cod()), xmw2z);
+                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.coc(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.cod()), ResultRemarks);
                     }
                     else
                     {
@@ -834,7 +834,7 @@ namespace DocumentImport {
                     fb = string.Concat(Resources.ResourceStrings.cof(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
                     if (errorText != string.Empty)
                     {
-                        xmw2z = CombinePath(xmw2z, errorText);
+                        ResultRemarks = CombinePath(ResultRemarks, errorText);
                     }
                 }
             }
@@ -867,10 +867,10 @@ namespace DocumentImport {
                 if (!result)
                 {
                     // Replaces the message field rather than adding to it.
-                    xmw2z = Resources.ResourceStrings.cob();
+                    ResultRemarks = Resources.ResourceStrings.cob();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -901,10 +901,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.coa();
+                    ResultRemarks = Resources.ResourceStrings.coa();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -948,10 +948,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cnz();
+                    ResultRemarks = Resources.ResourceStrings.cnz();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -992,10 +992,10 @@ namespace DocumentImport {
                 }
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cny();
+                    ResultRemarks = Resources.ResourceStrings.cny();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -1136,10 +1136,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cnp();
+                    ResultRemarks = Resources.ResourceStrings.cnp();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -1162,10 +1162,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cnn();
+                    ResultRemarks = Resources.ResourceStrings.cnn();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -1221,9 +1221,9 @@ namespace DocumentImport {
                     {
                         Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.ckx(), Resources.ResourceStrings.cmy(), new object[] { Resources.ResourceStrings.bfj(), ex3.Message });
                     }
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     fb = Resources.ResourceStrings.cni();
-                    xmw2z = errorText;
+                    ResultRemarks = errorText;
                 }
                 else
                 {
@@ -1242,7 +1242,7 @@ namespace DocumentImport {
                     }
                     // On success the message is cleared, so earlier notes for this item are
                     // dropped.
-                    xmw2z = "";
+                    ResultRemarks = "";
                     fb = Resources.ResourceStrings.cnm();
                 }
             }

@@ -134,7 +134,7 @@ namespace ListExport
         private bool bom { get { return _abTask; } set { _abTask = value; } }
         private int bon;
         private int boo;
-        private int bWxRE;
+        private int ResultNumber;
         private Hashtable columntypecollection;
         /// <summary>The column values of the metadata row (_metaDataHashTable, set up by ExportMetadata) under the name the row steps fill and read them by.</summary>
         private Hashtable columnValues { get { return _metaDataHashTable; } set { _metaDataHashTable = value; } }
@@ -372,7 +372,7 @@ namespace ListExport
         private string xmlfldrPath;
         private DataTable xmlGenTable;
         private DataTable xmlWsStructureTable;
-        private string xmw2z;
+        private string ResultRemarks;
         private bool YkOpB;
         private string ZLQ3L;
 

@@ -85,8 +85,8 @@ namespace ListExport
                         E1WXf = d.__n35486bd99d56c30be7b46863();
                         dr = strrootfolder;
                         ec = d.BYp5WZ(); ;
-                        bWxRE = 1;
-                        xmw2z = "";
+                        ResultNumber = 1;
+                        ResultRemarks = "";
                         dt = "";
                         dx = DateTime.Now;
                         ds = StringTable.ReadText242();
@@ -310,8 +310,8 @@ namespace ListExport
                                 // entry.
                                 Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText234(), StringTable.ReadText235());
                                 strListname = string.Empty;
-                                bWxRE = -700;
-                                xmw2z = strSPURL;
+                                ResultNumber = -700;
+                                ResultRemarks = strSPURL;
                                 du = StringTable.ReadText033();
                                 eg = StringTable.ReadText035();
                                 jt();
@@ -505,8 +505,8 @@ namespace ListExport
                         E1WXf = KSsPu;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         dt = "";
                         du = "";
                         MB3y8Z = strBatchID;
@@ -584,8 +584,8 @@ namespace ListExport
                         E1WXf = KSsPu;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         dt = "";
                         du = "";
                         MB3y8Z = strBatchID;
@@ -631,7 +631,7 @@ namespace ListExport
                         // except in the ReadStringAt758Len8 mode, where no row is written.
                         if (ExportSettings.__n092b58ae8835945738faf618() != StringTable.ReadStringAt758Len8())
                         {
-                            bWxRE = -3;
+                            ResultNumber = -3;
                             du = StringTable.ReadText233();
                             jt();
                             AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
@@ -757,10 +757,10 @@ namespace ListExport
                     {
                         if (YkOpB == false)
                         {
-                            bWxRE = -700;
+                            ResultNumber = -700;
                             OOkLy = 0;
                             du = StringTable.ReadText029();
-                            xmw2z = StringTable.ReadText030();
+                            ResultRemarks = StringTable.ReadText030();
                             jt();
                             AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
                             SaveSummaryRow();
@@ -881,8 +881,8 @@ namespace ListExport
                         E1WXf = KSsPu;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         dt = "";
                         du = "";
 
@@ -951,8 +951,8 @@ namespace ListExport
                         E1WXf = KSsPu;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         dt = "";
                         du = "";
 

@@ -59,8 +59,8 @@ namespace ListExport
                     xe.ht = ExportStrings.Ь();
                     xe.hl = ExportStrings.Э();
                     xe.ViewName = "";
-                    xe.bWxRE = 0;
-                    xe.xmw2z = "";
+                    xe.ResultNumber = 0;
+                    xe.ResultRemarks = "";
                     xe.hm = "";
                     xe.hn = "";
                     xe.hq = DateTime.Now;
@@ -150,7 +150,7 @@ namespace ListExport
                                 xe.hs = xe.ToRoundedKilobytes(FileHelper.vd(sourceFile)).ToString();
                                 xe.hn = ExportStrings.Ю();
                                 xe.io++;
-                                xe.bWxRE = 1;
+                                xe.ResultNumber = 1;
 
                                 // update the progress informations for massive export process
                                 xe.XTG6kZ++;
@@ -179,7 +179,7 @@ namespace ListExport
                                 // A file that already exists and may not be overwritten is counted
                                 // as skipped, not as an error. Its metadata row is still written
                                 // below.
-                                xe.bWxRE = 2;
+                                xe.ResultNumber = 2;
                                 xe.hn = ExportStrings.ω();       // File skipped message
                             }
                         }
@@ -220,9 +220,9 @@ namespace ListExport
                 {
                     // Any failure marks the item with an error status, and the exception text is
                     // kept for the status row.
-                    xe.bWxRE = -7;
+                    xe.ResultNumber = -7;
                     xe.hn = ExportStrings.ѓ();
-                    xe.xmw2z = ex.Message;
+                    xe.ResultRemarks = ex.Message;
 
                     ExportLogger.GetLogger().WriteToLog(ExportStrings.Я(), ExportStrings.є(), ex.Message);
                 }
@@ -300,7 +300,7 @@ namespace ListExport
                 {
                     // This catch only sees failures outside ExportFile, such as an unreadable
                     // folder, because ExportFile handles its own errors.
-                    xe.bWxRE = -7;
+                    xe.ResultNumber = -7;
                     xe.OOkLy = 0;
                     xe.hn = ExportStrings.ϊ();   // File not available message
 
@@ -453,14 +453,14 @@ namespace ListExport
                             {
                                 // unable to load mapped credentials
                                 xe.hn = ExportStrings.ш();
-                                xe.xmw2z = ExportStrings.щ();
+                                xe.ResultRemarks = ExportStrings.щ();
                             }
                         }
                         else
                         {
                             // unable to load mapped credentials
                             xe.hn = ExportStrings.ш();
-                            xe.xmw2z = ExportStrings.щ();
+                            xe.ResultRemarks = ExportStrings.щ();
                         }
                     }
                     else
@@ -674,7 +674,7 @@ namespace ListExport
                     }
                     // Writing the row marks the item as successful, even for a folder or a skipped
                     // file.
-                    xe.bWxRE = 1;
+                    xe.ResultNumber = 1;
 
                 }
                 catch (Exception ex)
@@ -735,8 +735,8 @@ namespace ListExport
                         xo.ht = ExportStrings.Ь();
                         xo.hl = ExportStrings.Э();
                         xo.ViewName = "";
-                        xo.bWxRE = 0;
-                        xo.xmw2z = "";
+                        xo.ResultNumber = 0;
+                        xo.ResultRemarks = "";
                         xo.hm = "";
                         xo.hn = "";
                         xo.hq = DateTime.Now;
@@ -751,7 +751,7 @@ namespace ListExport
 
                         xo.hn = ExportStrings.Ю();
                         xo.io++;
-                        xo.bWxRE = 1;
+                        xo.ResultNumber = 1;
 
                         // update the process status informations of the saved file
                         xo.WriteCompletedItem();
@@ -787,7 +787,7 @@ namespace ListExport
                 }
                 catch (Exception ex)
                 {
-                    xo.bWxRE = -7;
+                    xo.ResultNumber = -7;
                     xo.OOkLy = 0;
                     xo.hn = ExportStrings.ϊ();   // File not available message
 
@@ -969,7 +969,7 @@ namespace ListExport
                     xp.hv = string.Empty;
                     xp.yNelrZ = itemResult.zlo9I();
                     xp.hn = ExportStrings.Ί();       // metadata column mapped file error...
-                    xp.xmw2z = ExportStrings.Ό();
+                    xp.ResultRemarks = ExportStrings.Ό();
                     xp.WriteItemSummary();
                     if (!xp.IsBufferingEnabled)
                     {
@@ -1066,9 +1066,9 @@ namespace ListExport
                             catch (Exception ex)
                             {
                                 succeeded = false;
-                                xp.bWxRE = -11;
+                                xp.ResultNumber = -11;
                                 xp.hn = ExportStrings.Ц();
-                                xp.xmw2z = ex.Message;
+                                xp.ResultRemarks = ex.Message;
 
                                 ExportLogger.GetLogger().WriteToLog(ExportStrings.bxd(), ExportStrings.Л(), ex.Message, ex.StackTrace);
                             }

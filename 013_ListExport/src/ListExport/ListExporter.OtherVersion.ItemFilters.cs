@@ -167,8 +167,8 @@ namespace ListExport
                 // These per-item status fields are reset here so that ExportToFile and everything
                 // after it see values from this item only, not from the previous call.
                 OOkLy = 1;
-                bWxRE = 0;
-                xmw2z = "";
+                ResultNumber = 0;
+                ResultRemarks = "";
                 hm = "";
                 lastResponse = "";
                 hs = a.ExportStrings.Ь();
@@ -248,8 +248,8 @@ namespace ListExport
                             {
                                 hasError = true;
                                 lastResponse = a.ExportStrings.azg();
-                                xmw2z = AppendPathSegment(a.ExportStrings.azh(), ConditionText);
-                                bWxRE = -4;
+                                ResultRemarks = AppendPathSegment(a.ExportStrings.azh(), ConditionText);
+                                ResultNumber = -4;
                                 hz = a.ExportStrings.azi() + item.xmaZdZ().__na125081a0ea7a5c88b26f709() + a.ExportStrings.azj();
                                 io = 0;
                             }
@@ -270,7 +270,7 @@ namespace ListExport
                                 #endregion
                                 else
                                 {
-                                    bWxRE = 0;
+                                    ResultNumber = 0;
                                     hk = "";
                                     lastResponse = a.ExportStrings.azl();
                                 }
@@ -872,16 +872,16 @@ namespace ListExport
                     }
                     else if (searchClient.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.NONE)
                     {
-                        bWxRE = -900;
+                        ResultNumber = -900;
                         lastResponse = a.ExportStrings.ayc();
-                        xmw2z = a.ExportStrings.ayd();
+                        ResultRemarks = a.ExportStrings.ayd();
                     }
                 }
             }
             catch (Exception ex)
             {
-                xmw2z = ex.Message;
-                bWxRE = -500;
+                ResultRemarks = ex.Message;
+                ResultNumber = -500;
                 responseText = a.ExportStrings.aye();
                 Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.ach(), a.ExportStrings.ayb(), ex.Message);
             }

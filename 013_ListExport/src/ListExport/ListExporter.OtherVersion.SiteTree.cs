@@ -308,8 +308,8 @@ namespace ListExport
                             ListRootUrl = site.__n35486bd99d56c30be7b46863();
                             hk = exportPath;
                             hv = site.BYp5WZ();
-                            bWxRE = 1;
-                            xmw2z = "";
+                            ResultNumber = 1;
+                            ResultRemarks = "";
                             hm = "";
                             hq = System.DateTime.Now;
                             hl = a.ExportStrings.bmy();
@@ -680,8 +680,8 @@ namespace ListExport
                                 // The -700 status marks a null list entry in the report. The row
                                 // is written, counted and saved before the loop moves on to the
                                 // next list.
-                                bWxRE = -700;
-                                xmw2z = sourceUrl;
+                                ResultNumber = -700;
+                                ResultRemarks = sourceUrl;
                                 hn = a.ExportStrings.ғ();
                                 hz = a.ExportStrings.җ();
                                 WriteCompletedItem();

@@ -80,9 +80,9 @@ namespace ListExport
                             {
                                 this.pv.currentList = null;
                                 this.pv.ppyWz = null;
-                                this.pv.bWxRE = -700;
+                                this.pv.ResultNumber = -700;
                                 this.pv.du = StringTable.ReadText029();
-                                this.pv.xmw2z = StringTable.ReadText030();
+                                this.pv.ResultRemarks = StringTable.ReadText030();
                                 this.pv.OOkLy = 0;
                                 this.pv.jt();
                                 this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
@@ -174,7 +174,7 @@ namespace ListExport
                                     if (suppressError == false)
                                     {
                                         this.pv.JQZYnZ = string.Empty;
-                                        this.pv.bWxRE = -700;
+                                        this.pv.ResultNumber = -700;
                                         this.pv.du = StringTable.ReadText033();
                                         this.pv.jt();
                                         this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
@@ -591,9 +591,9 @@ namespace ListExport
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pk.bWxRE = -11;
+                        this.pk.ResultNumber = -11;
                         this.pk.du = StringTable.ReadText058();
-                        this.pk.xmw2z = ex.Message;
+                        this.pk.ResultRemarks = ex.Message;
                         LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
                     }
                     finally
@@ -862,9 +862,9 @@ namespace ListExport
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pq.bWxRE = -11;
+                        this.pq.ResultNumber = -11;
                         this.pq.du = StringTable.ReadText042();
-                        this.pq.xmw2z = ex.Message;
+                        this.pq.ResultRemarks = ex.Message;
                         LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
                     }
                     finally

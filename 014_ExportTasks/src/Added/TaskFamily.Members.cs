@@ -220,11 +220,11 @@ namespace App.Sharepoint.Export
     /// </summary>
     internal partial class FolderStatistics
     {
-        internal int bWxRE { get => Revision; set => Revision = value; }
+        internal int ResultNumber { get => Revision; set => Revision = value; }
 
         internal string Message { get => Owner; set => Owner = value; }
 
-        internal string xmw2z { get => Owner; set => Owner = value; }
+        internal string ResultRemarks { get => Owner; set => Owner = value; }
 
         internal string ErrorMessage { get => Owner; set => Owner = value; }
 
@@ -239,7 +239,7 @@ namespace App.Sharepoint.Export
 
     internal partial class ExportStatistics
     {
-        internal int bWxRE { get => Revision; set => Revision = value; }
+        internal int ResultNumber { get => Revision; set => Revision = value; }
     }
 
     /// <summary>The export target under the names the task family reads it by.</summary>

@@ -51,7 +51,7 @@ namespace ExportTasks
                 
                 // The status starts as success and is downgraded to -1 below if no file key can be
                 // derived from the folder URL.
-                this.ResultInfo.bWxRE = 1;
+                this.ResultInfo.ResultNumber = 1;
                 this.Destination = this.SourceKey;
                 string folderId = await this.tf.__n3a21fcf66279c01ec0056d00();
                 this.FileKey = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(folderId);
@@ -59,8 +59,8 @@ namespace ExportTasks
                 // continues and the remaining fields are still filled.
                 if(string.IsNullOrEmpty(this.FileKey))
                 {
-                    this.ResultInfo.bWxRE = -1;
-                    this.RecordData.bWxRE = -1;
+                    this.ResultInfo.ResultNumber = -1;
+                    this.RecordData.ResultNumber = -1;
                     System.Threading.Interlocked.Increment(ref this.ti.crz.ErrorCount);
                 }
                 
@@ -73,10 +73,10 @@ namespace ExportTasks
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
             }
         }
@@ -92,8 +92,8 @@ namespace ExportTasks
             // still run, and true can still be returned.
             if(string.IsNullOrEmpty(await this.tf.__n3a21fcf66279c01ec0056d00()))
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
             }
             
             bool canExport = true;
@@ -104,7 +104,7 @@ namespace ExportTasks
                 // as skipped in both counters.
                 if(this.Settings.CurrentItem.agr.ImportFolderStructureOnly)
                 {
-                    this.ResultInfo.bWxRE = 0;
+                    this.ResultInfo.ResultNumber = 0;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
                     System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                     System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
@@ -127,7 +127,7 @@ namespace ExportTasks
                         // counted as skipped and is not exported.
                         if (this.Settings.CurrentItem.KSsPu != relativeWebUrl)
                         {
-                            this.ResultInfo.bWxRE = 0;
+                            this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
                             System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                             
@@ -140,7 +140,7 @@ namespace ExportTasks
                     {
                         if((await this.tf.xmaZdZ().__n3a21fcf66279c01ec0056d00()) != relativeWebUrl)
                         {
-                            this.ResultInfo.bWxRE = 0;
+                            this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
                             System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                             System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
@@ -180,9 +180,9 @@ namespace ExportTasks
                         {
                             return true;
                         }
-                        this.ResultInfo.bWxRE = 0;
+                        this.ResultInfo.ResultNumber = 0;
                         this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
-                        this.RecordData.bWxRE = 0;
+                        this.RecordData.ResultNumber = 0;
                         
                         System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                         System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
@@ -193,10 +193,10 @@ namespace ExportTasks
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
                 canExport = false;
             }
@@ -238,10 +238,10 @@ namespace ExportTasks
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
             }
@@ -276,10 +276,10 @@ namespace ExportTasks
                 // A blank one fails the item before any directory is created.
                 if(string.IsNullOrWhiteSpace(rootWeb) || string.IsNullOrWhiteSpace(parentWeb))
                 {
-                    this.ResultInfo.bWxRE = -1;
-                    this.RecordData.bWxRE = -1;
+                    this.ResultInfo.ResultNumber = -1;
+                    this.RecordData.ResultNumber = -1;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                    this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText316();
+                    this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText316();
                     
                     Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError
                     (
@@ -431,19 +431,19 @@ namespace ExportTasks
             }
             catch(System.UnauthorizedAccessException accessException)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText273();
+                this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
             }
@@ -498,19 +498,19 @@ namespace ExportTasks
             }
             catch (System.UnauthorizedAccessException accessException)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText272();
-                this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText273();
+                this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
             }

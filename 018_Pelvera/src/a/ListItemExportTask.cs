@@ -74,7 +74,7 @@ namespace a {
                         vj.ew = bo.ҝ();
                         // Reset to -1 after completion, alongside the text refresh through
                         // oJu9V().
-                        vj.bWxRE = -1;
+                        vj.ResultNumber = -1;
                         string text = string.Empty;
                         // A failure while formatting VQ4KzZ is logged and leaves text empty, so
                         // the status message is still written.
@@ -83,7 +83,7 @@ namespace a {
                         } catch (Exception ex) {
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.Ң(), bo.ң(), ex.Message);
                         }
-                        vj.xmw2z = string.Concat(bo.Ү(), text, bo.ү());
+                        vj.ResultRemarks = string.Concat(bo.Ү(), text, bo.ү());
                         vj.oJu9V();
                     }
                 } catch (Exception ex2) {

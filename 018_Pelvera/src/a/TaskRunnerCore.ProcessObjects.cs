@@ -98,8 +98,8 @@ namespace a
                                 // key would match the wrong item.
                                 if (SNrw1Z == null)
                                 {
-                                    bWxRE = -700;
-                                    xmw2z = "";
+                                    ResultNumber = -700;
+                                    ResultRemarks = "";
                                     ew = bo.cap() + keyColumn.Trim() + bo.chi();
 
                                     oJu9V();
@@ -112,8 +112,8 @@ namespace a
 
                                 if (kx == null)
                                 {
-                                    bWxRE = -700;
-                                    xmw2z = "";
+                                    ResultNumber = -700;
+                                    ResultRemarks = "";
                                     ew = bo.cap() + keyColumn.Trim() + bo.chj();
 
                                     oJu9V();
@@ -184,7 +184,7 @@ namespace a
                                         else
                                         {
                                             result = false;
-                                            bWxRE = -10;
+                                            ResultNumber = -10;
                                             XdTeeZ = sourceItem.Title;
                                             ew = bo.chk();
 
@@ -196,11 +196,11 @@ namespace a
                                     else if (jm.ItemOptions.Option == ExistingItemSettingsOptions.Skip)
                                     {
                                         result = false;
-                                        bWxRE = 2;
+                                        ResultNumber = 2;
                                         XdTeeZ = sourceItem.Title;
                                         ZV65k = jw.Title;
                                         ew = bo.chl();
-                                        xmw2z = "";
+                                        ResultRemarks = "";
 
                                         oJu9V();
                                     }
@@ -210,9 +210,9 @@ namespace a
                         else if (T3x3s)
                         {
                             result = false;
-                            bWxRE = -700;
+                            ResultNumber = -700;
                             ew = bo.cas();
-                            xmw2z = jMDAlZ;
+                            ResultRemarks = jMDAlZ;
 
                             oJu9V();
                             nh();
@@ -278,12 +278,12 @@ namespace a
                                 if (targetFolder.AssociatedItem != null && targetFolder.AssociatedItem.Exists)
                                     jw = targetFolder.AssociatedItem;
 
-                                bWxRE = 2;
+                                ResultNumber = 2;
                                 // jw is set just above only when the item exists, which the outer
                                 // condition already ensures.
                                 ZV65k = jw.Title;
                                 ew = bo.bva();
-                                xmw2z = "";
+                                ResultRemarks = "";
 
                                 oJu9V();
 
@@ -386,12 +386,12 @@ namespace a
                                         et = "";
                                         er = areaWeb.Url;
                                         eu = "";
-                                        bWxRE = -800;
+                                        ResultNumber = -800;
                                         XdTeeZ = areaWeb.Title;
                                         ZV65k = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
-                                            xmw2z = bo.bac();
+                                            ResultRemarks = bo.bac();
 
                                         oJu9V();
                                     }
@@ -421,12 +421,12 @@ namespace a
                                         et = "";
                                         er = subWeb.Url;
                                         eu = "";
-                                        bWxRE = -800;
+                                        ResultNumber = -800;
                                         XdTeeZ = subWeb.Title;
                                         ZV65k = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
-                                            xmw2z = bo.bac();
+                                            ResultRemarks = bo.bac();
 
                                         oJu9V();
                                     }
@@ -475,7 +475,7 @@ namespace a
                                 et = "";
                                 er = subArea.AreaUrl;
                                 eu = "";
-                                bWxRE = -800;
+                                ResultNumber = -800;
                                 XdTeeZ = subArea.AreaName;
                                 ZV65k = "";
                                 ew = bo.cha() + subArea.AreaName + bo.chb();
@@ -544,8 +544,8 @@ namespace a
                             et = targetFolder.AbsoluteUrl;
                             eu = targetFolder.ContainingList.AbsoluteUrl;
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             errorDetails = string.Empty;
 
@@ -589,8 +589,8 @@ namespace a
                                             if (gu)
                                                 break;
 
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
 
                                             errorDetails = string.Empty;
 
@@ -612,7 +612,7 @@ namespace a
                                                 limitReached = true;
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                                 fa = version.ID.ToString();
                                                 fb = version.ID.ToString();
                                                 report = true;
@@ -680,8 +680,8 @@ namespace a
                                 }
                             }
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             errorDetails = string.Empty;
 
@@ -744,7 +744,7 @@ namespace a
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
 
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                             }
                                             // The row reports the same version in both columns, so
                                             // a skipped current version shows as a single version.
@@ -765,8 +765,8 @@ namespace a
                         {
                             copied = false;
                             report = true;
-                            bWxRE = -7;
-                            xmw2z = ex.Message;
+                            ResultNumber = -7;
+                            ResultRemarks = ex.Message;
                             ew = bo.asd();
 
                             PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
@@ -784,9 +784,9 @@ namespace a
                         if (!string.IsNullOrEmpty(jh))
                         {
                             nothingExported = false;
-                            bWxRE = 2;
+                            ResultNumber = 2;
                             ew = bo.cdp();
-                            xmw2z = jh;
+                            ResultRemarks = jh;
                         }
                         else if (string.IsNullOrEmpty(ew))
                         {
@@ -795,7 +795,7 @@ namespace a
                             ZV65k = sourceFile.Name;
                             ep = bo.cgy();
                             ew = bo.cdq();
-                            bWxRE = 2;
+                            ResultNumber = 2;
                         }
                     }
                 }
@@ -804,8 +804,8 @@ namespace a
             {
                 copied = false;
                 report = true;
-                bWxRE = -7;
-                xmw2z = ex.Message;
+                ResultNumber = -7;
+                ResultRemarks = ex.Message;
                 ew = bo.asd();
 
                 PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
@@ -889,8 +889,8 @@ namespace a
                             et = targetFolder.AbsoluteUrl;
                             eu = targetFolder.ParentFolder.AbsoluteUrl;
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             ev = "";
                             ew = "";
@@ -925,8 +925,8 @@ namespace a
                                             if (gu)
                                                 break;
 
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
 
                                             ev = "";
                                             ew = "";
@@ -948,7 +948,7 @@ namespace a
                                             {
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                                 report = true;
                                                 break;
                                             }
@@ -998,8 +998,8 @@ namespace a
                                 }
                             }
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             ev = "";
                             ew = "";
@@ -1055,7 +1055,7 @@ namespace a
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
 
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                             }
                                             report = true;
                                         }
@@ -1073,8 +1073,8 @@ namespace a
                         {
                             copied = false;
                             report = true;
-                            bWxRE = -7;
-                            xmw2z = ex.Message;
+                            ResultNumber = -7;
+                            ResultRemarks = ex.Message;
                             ew = bo.asd();
 
                             PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
@@ -1089,15 +1089,15 @@ namespace a
                         if (!string.IsNullOrEmpty(jh))
                         {
                             nothingExported = false;
-                            bWxRE = 2;
+                            ResultNumber = 2;
                             ew = bo.cdp();
-                            xmw2z = jh;
+                            ResultRemarks = jh;
                         }
                         else if (string.IsNullOrEmpty(ew))
                         {
                             nothingExported = false;
                             ew = bo.cdq();
-                            bWxRE = 2;
+                            ResultNumber = 2;
                         }
                     }
                 }
@@ -1106,8 +1106,8 @@ namespace a
             {
                 copied = false;
                 report = true;
-                bWxRE = -7;
-                xmw2z = ex.Message;
+                ResultNumber = -7;
+                ResultRemarks = ex.Message;
                 ew = bo.ә();
 
                 PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgj(), ex.Message);

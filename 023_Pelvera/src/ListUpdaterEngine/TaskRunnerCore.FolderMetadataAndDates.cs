@@ -407,20 +407,20 @@ namespace ListUpdaterEngine
 				{
 					// -704 marks an error while evaluating the rule; 20 marks an item skipped
 					// because its rule was not met, and that case increments jw.
-					bWxRE = -704;
+					ResultNumber = -704;
 					jl = b.y.agh();
 					if (umLokZ)
 					{
-						xmw2z = text;
+						ResultRemarks = text;
 					}
 					else
 					{
-						xmw2z = gv;
+						ResultRemarks = gv;
 					}
 				}
 				else
 				{
-					bWxRE = 20;
+					ResultNumber = 20;
 					jl = b.y.agi();
 					jw++;
 				}
@@ -454,11 +454,11 @@ namespace ListUpdaterEngine
 				{
 					gj = true;
 				}
-				if (xmw2z != string.Empty && !xmw2z.EndsWith(b.y.aay()))
+				if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(b.y.aay()))
 				{
-					xmw2z += b.y.aay();
+					ResultRemarks += b.y.aay();
 				}
-				xmw2z = xmw2z + b.y.agl() + MetadataValidationMessage;
+				ResultRemarks = ResultRemarks + b.y.agl() + MetadataValidationMessage;
 				ne(it, MetadataValidationMessage);
 			}
 			if (!hf || yVWHu)
@@ -472,9 +472,9 @@ namespace ListUpdaterEngine
 			if (hh)
 			{
 				ju++;
-				bWxRE = -800;
+				ResultNumber = -800;
 				jl = b.y.agm();
-				xmw2z = b.y.agn();
+				ResultRemarks = b.y.agn();
 				errorDetails = string.Empty;
 				ZmeCY();
 				eaBt();

@@ -748,9 +748,9 @@ namespace ListUpdaterEngine
         {
             get
             {
-                // A job stays resumable until the same error number (jd equal to bWxRE) has been
+                // A job stays resumable until the same error number (jd equal to ResultNumber) has been
                 // counted 1000 times; any other error number leaves it resumable.
-                if (this.jd == bWxRE)
+                if (this.jd == ResultNumber)
                 {
                     if (this.L5xk8Z >= 1000)
                     {
@@ -775,9 +775,9 @@ namespace ListUpdaterEngine
             try
             {
                 // Checking whether the specific actual error needs to be counted as errors or not
-                if (gn.ErrorNumbers.Contains(this.bWxRE))
+                if (gn.ErrorNumbers.Contains(this.ResultNumber))
                 {
-                    if (this.jd == bWxRE && this.gn.Metadata.CountAsError)
+                    if (this.jd == ResultNumber && this.gn.Metadata.CountAsError)
                     {
                         L5xk8Z++;
                     }
@@ -786,13 +786,13 @@ namespace ListUpdaterEngine
                         // The first occurrence of a counted error sets the counter to 0, so the
                         // 1000 limit in bba is reached on the 1001st consecutive occurrence.
                         L5xk8Z = 0;
-                        this.jd = bWxRE;
+                        this.jd = ResultNumber;
                     }
                 }
                 else
                 {
                     L5xk8Z = 0;
-                    this.jd = bWxRE;
+                    this.jd = ResultNumber;
                 }
             }
             catch (Exception e)
@@ -833,8 +833,8 @@ namespace ListUpdaterEngine
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(bWxRE)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.xmw2z)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
@@ -844,7 +844,7 @@ namespace ListUpdaterEngine
                     // A negative error number or a non-empty error text counts as a failure; it
                     // increments both failure counters, copies the row to ErrorLog.txt and updates
                     // the resumption counter.
-                    if (this.bWxRE < 0 || this.xmw2z != string.Empty) // if an error has occured (other than informational update)
+                    if (this.ResultNumber < 0 || this.ResultRemarks != string.Empty) // if an error has occured (other than informational update)
                     {
                         // this is a failed export - switch failed counter
                         HFGYp++;
@@ -860,7 +860,7 @@ namespace ListUpdaterEngine
                     jl = "1300";
                     this.nk();
                     jl = string.Empty;
-                    xmw2z = string.Empty;
+                    ResultRemarks = string.Empty;
                     errorDetails = string.Empty;
                 }
             }
@@ -891,8 +891,8 @@ namespace ListUpdaterEngine
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(bWxRE)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.xmw2z)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(ResultNumber)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.ResultRemarks)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
@@ -979,7 +979,7 @@ namespace ListUpdaterEngine
             zU60U = UpdateResult.Incomplete;
             
             // reset error log columns
-            xmw2z = string.Empty;
+            ResultRemarks = string.Empty;
             errorDetails = string.Empty;
             jl = string.Empty;
             this.jm = System.DateTime.Now;
@@ -1094,7 +1094,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// This method is used to append the given error description to the xmw2z and errorDetails variables to be written to the error log
+        /// This method is used to append the given error description to the ResultRemarks and errorDetails variables to be written to the error log
         /// </summary>
         /// <param name="message">message</param>
         /// <param name="bAppendNewLine">bAppendNewLine</param>
@@ -1102,19 +1102,19 @@ namespace ListUpdaterEngine
         {
             if (!string.IsNullOrEmpty(message))
             {
-                // append to xmw2z
+                // append to ResultRemarks
                 if (bAppendNewLine)
                 {
-                    // With bAppendNewLine, messages build xmw2z one per line, with no duplicate
+                    // With bAppendNewLine, messages build ResultRemarks one per line, with no duplicate
                     // newline when the text already ends with one.
-                    if (xmw2z != string.Empty)
+                    if (ResultRemarks != string.Empty)
                     {
-                        if (!xmw2z.EndsWith(System.Environment.NewLine))
+                        if (!ResultRemarks.EndsWith(System.Environment.NewLine))
                         {
-                            xmw2z += System.Environment.NewLine;
+                            ResultRemarks += System.Environment.NewLine;
                         }
                     }
-                    xmw2z += message;
+                    ResultRemarks += message;
                 }
                 else
                 {

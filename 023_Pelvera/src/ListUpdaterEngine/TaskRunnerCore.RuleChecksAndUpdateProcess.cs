@@ -344,9 +344,9 @@ namespace ListUpdaterEngine
                     DataRow dr = null;
 
                     jn = b.y.aiv();
-                    xmw2z = "";
+                    ResultRemarks = "";
                     jl = "";
-                    bWxRE = 0;
+                    ResultNumber = 0;
 
                     try
                     {
@@ -758,8 +758,8 @@ namespace ListUpdaterEngine
                                 {
                                     // Without a usable reference field the row is counted as
                                     // failed with -700 and skipped.
-                                    bWxRE = -700;
-                                    xmw2z = "";
+                                    ResultNumber = -700;
+                                    ResultRemarks = "";
                                     jl = b.y.ark();
                                     ju++;
                                     ZmeCY();
@@ -774,9 +774,9 @@ namespace ListUpdaterEngine
                                 FgEbh(gr);
                                 jk = gk;
                                 jn = b.y.aiv();
-                                xmw2z = "";
+                                ResultRemarks = "";
                                 jl = "";
-                                bWxRE = 0;
+                                ResultNumber = 0;
                                 XqWYD();
 
                                 nf();
@@ -787,8 +787,8 @@ namespace ListUpdaterEngine
                                 // Clearing the cached path forces the next row to reopen a list
                                 // instead of reusing one that failed to load.
                                 parentListItemFolderPath = string.Empty;
-                                bWxRE = -700;
-                                xmw2z = localMessage;
+                                ResultNumber = -700;
+                                ResultRemarks = localMessage;
                                 jl = b.y.arm();
                                 ju++;
                                 nk();
@@ -802,8 +802,8 @@ namespace ListUpdaterEngine
                             // A failed open also clears the cached path, so the next row does not
                             // take the failed list as already open.
                             parentListItemFolderPath = string.Empty;
-                            bWxRE = -700;
-                            xmw2z = error.Message;
+                            ResultNumber = -700;
+                            ResultRemarks = error.Message;
                             jl = b.y.arm();
                             ju++;
                             nk();
@@ -824,8 +824,8 @@ namespace ListUpdaterEngine
                             // Clearing the cached path here means the next row opens its list
                             // again even if it shares this row's path.
                             parentListItemFolderPath = string.Empty;
-                            bWxRE = -700;
-                            xmw2z = b.y.aro();
+                            ResultNumber = -700;
+                            ResultRemarks = b.y.aro();
                             jl = b.y.arp();
                             ju++;
                             ZmeCY();
@@ -862,8 +862,8 @@ namespace ListUpdaterEngine
                             {
                                 if (!ky(ref newList))
                                 {
-                                    bWxRE = -2;
-                                    xmw2z = b.y.arq();
+                                    ResultNumber = -2;
+                                    ResultRemarks = b.y.arq();
                                     jl = b.y.aqa();
                                     ZmeCY();
                                     newList.Dispose();
@@ -884,8 +884,8 @@ namespace ListUpdaterEngine
                     // left the row above.
                     if (ZLQ3L == b.y.aec() && jr == null)
                     {
-                        bWxRE = -2;
-                        xmw2z = b.y.aro();
+                        ResultNumber = -2;
+                        ResultRemarks = b.y.aro();
                         jl = b.y.arr();
                         ZmeCY();
                         continue;

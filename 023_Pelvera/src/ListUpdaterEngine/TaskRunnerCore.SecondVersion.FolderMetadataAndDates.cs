@@ -473,20 +473,20 @@ namespace ListUpdaterEngine
             {
                 if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.ErrorOccurred))
                 {
-                    this.bWxRE = -704;
+                    this.ResultNumber = -704;
                     this.ff = a.y.ald();
                     if ((this.umLokZ == true))
                     {
-                        this.xmw2z = ruleMessage;
+                        this.ResultRemarks = ruleMessage;
                     }
                     else
                     {
-                        this.xmw2z = this.gt;
+                        this.ResultRemarks = this.gt;
                     }
                 }
                 else
                 {
-                    this.bWxRE = 20;
+                    this.ResultNumber = 20;
                     this.ff = a.y.ale();
                     this.fq = (this.fq + 1);
                 }
@@ -525,12 +525,12 @@ namespace ListUpdaterEngine
                         this.gh = true;
                     }
                 }
-                if (((this.xmw2z != string.Empty) 
-                            && (false == this.xmw2z.EndsWith(a.y.ε()))))
+                if (((this.ResultRemarks != string.Empty) 
+                            && (false == this.ResultRemarks.EndsWith(a.y.ε()))))
                 {
-                    this.xmw2z = (this.xmw2z + a.y.ε());
+                    this.ResultRemarks = (this.ResultRemarks + a.y.ε());
                 }
-                this.xmw2z = (this.xmw2z + (a.y.alh() + this.MetadataValidationMessage));
+                this.ResultRemarks = (this.ResultRemarks + (a.y.alh() + this.MetadataValidationMessage));
                 jc(this.en, this.MetadataValidationMessage);
             }
             // yVWHu forces a skip even when the rules allow import.
@@ -546,9 +546,9 @@ namespace ListUpdaterEngine
                 if ((this.dd == true))
                 {
                     this.fo = (this.fo + 1);
-                    this.bWxRE = -800;
+                    this.ResultNumber = -800;
                     this.ff = a.y.ack();
-                    this.xmw2z = a.y.ali();
+                    this.ResultRemarks = a.y.ali();
                     this.errorDetails = string.Empty;
                     this.ZmeCY();
                     this.eaBt();

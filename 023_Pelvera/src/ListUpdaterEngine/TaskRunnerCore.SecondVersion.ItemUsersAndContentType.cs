@@ -670,7 +670,7 @@ namespace ListUpdaterEngine
                 {
                     if (name.Contains(a.y.wy()))
                     {
-                        xmw2z = jv(a.y.alw() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name) + a.y.alx(), xmw2z);
+                        ResultRemarks = jv(a.y.alw() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name) + a.y.alx(), ResultRemarks);
                     }
                     else
                     {
@@ -700,11 +700,11 @@ namespace ListUpdaterEngine
                 // replaces any success text.
                 if (!succeeded)
                 {
-                    bWxRE = -705;
+                    ResultNumber = -705;
                     this.ff = a.y.alz() + Pelvera.Windows.Application.Text.StringFormat.Quotes(name);
                     if (errorDetail != string.Empty)
                     {
-                        xmw2z = jv(xmw2z, errorDetail);
+                        ResultRemarks = jv(ResultRemarks, errorDetail);
                     }
                 }
             }

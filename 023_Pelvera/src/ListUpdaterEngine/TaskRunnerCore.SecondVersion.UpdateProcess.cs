@@ -38,9 +38,9 @@ namespace ListUpdaterEngine
                     // The per-row status fields are reset at the top of each pass so that a row's
                     // result never carries the previous row's message or code.
                     fh = a.y.adh();
-                    xmw2z = "";
+                    ResultRemarks = "";
                         ff = "";
-                    bWxRE = 0;
+                    ResultNumber = 0;
                     
                     try
                     {
@@ -534,8 +534,8 @@ namespace ListUpdaterEngine
                                         }
                                         else
                                         {
-                                            bWxRE = -700;
-                                            xmw2z = "";
+                                            ResultNumber = -700;
+                                            ResultRemarks = "";
                                             ff = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
                                             fo++;
                                             ZmeCY();
@@ -551,9 +551,9 @@ namespace ListUpdaterEngine
                                         FgEbh(gp);
                                         fe = gi;
                                         fh = a.y.adh();
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         ff = "";
-                                        bWxRE = 0;
+                                        ResultNumber = 0;
                                         XqWYD();
                                         jd();
                                     }
@@ -563,8 +563,8 @@ namespace ListUpdaterEngine
                                         // none, so the status never shows an empty error.
                                         errorMessage = string.IsNullOrEmpty(siteError) ? "Unable to Ascertain Reason that led to Failure" : siteError;
                                         previousSiteUrl = string.Empty;
-                                        bWxRE = -700;
-                                        xmw2z = errorMessage;
+                                        ResultNumber = -700;
+                                        ResultRemarks = errorMessage;
                                         ff = "Site or Folder not Found";
                                         fo++;
                                         ji();
@@ -582,8 +582,8 @@ namespace ListUpdaterEngine
                                 // Any exception while opening the site is handled like a missing
                                 // site. The row is marked -700, counted in fo, and skipped.
                                 previousSiteUrl = string.Empty;
-                                bWxRE = -700;
-                                xmw2z = xs.Message;
+                                ResultNumber = -700;
+                                ResultRemarks = xs.Message;
                                 ff = "Site or Folder not Found";                                
                                 fo++;
                                 ji();
@@ -603,8 +603,8 @@ namespace ListUpdaterEngine
                             if ((ZLQ3L == a.y.ώ()))
                             {
                                 previousSiteUrl = string.Empty;
-                                bWxRE = -700;
-                                xmw2z = "Unable to create Folders on Destination because Action was set to Delete ";
+                                ResultNumber = -700;
+                                ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
                                 ff = "Target Folder does not Exist For Deletion";
                                 ZmeCY();
                                 continue;
@@ -639,8 +639,8 @@ namespace ListUpdaterEngine
                                     {
                                         if (!(jo(ref folder )))
                                         {
-                                            bWxRE = -2;
-                                            xmw2z = "Unable to Create Folders along the Specified Path";
+                                            ResultNumber = -2;
+                                            ResultRemarks = "Unable to Create Folders along the Specified Path";
                                             ff = "Folders not Available in Path";
                                             ZmeCY();                                           
                                             folder.Dispose();
@@ -663,8 +663,8 @@ namespace ListUpdaterEngine
                         // delete folder. The code is -2 here, unlike the -700 used in mode ώ.
                         if (ZLQ3L == a.y.um() && fl == null)
                         {
-                            bWxRE = -2;
-                            xmw2z = "Unable to create Folders on Destination because Action was set to Delete ";
+                            ResultNumber = -2;
+                            ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
                             ff = "Target Folder does not Exist For Deletion";
                             ZmeCY();
                         }
@@ -917,8 +917,8 @@ namespace ListUpdaterEngine
 						{
 							if ((!jo(ref folder)))
 							{
-								bWxRE = -2;
-								xmw2z = a.y.acz();
+								ResultNumber = -2;
+								ResultRemarks = a.y.acz();
 								ff = "Folders not Available in Path";
 								ZmeCY();                        
 								folder.Dispose();
@@ -1010,8 +1010,8 @@ namespace ListUpdaterEngine
                 }
                 else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown )
                 {
-                    bWxRE = -702;
-                    xmw2z = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
+                    ResultNumber = -702;
+                    ResultRemarks = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
                     ff = "Folder not Available on Destination";
                     ZmeCY();
                     eaBt();

@@ -644,13 +644,13 @@ namespace ListUpdaterEngine
                 {
                     // -704 marks a rule evaluation error. An ordinary unmet rule uses 20 and
                     // increments the skipped counter hl.
-                    bWxRE = -704;
+                    ResultNumber = -704;
                     ha = isDeleteAction ? u.aov() : u.adn();
-                    xmw2z = umLokZ ? ruleMessage : fy;
+                    ResultRemarks = umLokZ ? ruleMessage : fy;
                 }
                 else
                 {
-                    bWxRE = 20;
+                    ResultNumber = 20;
                     ha = isDeleteAction ? u.aow() : u.adp();
                     hl++;
                 }
@@ -676,7 +676,7 @@ namespace ListUpdaterEngine
             {
                 if (ha == "")
                 {
-                    bWxRE = -10;
+                    ResultNumber = -10;
                     ha = u.ads();
                 }
                 else
@@ -690,7 +690,7 @@ namespace ListUpdaterEngine
             {
                 if (ha == "")
                 {
-                    bWxRE = -10;
+                    ResultNumber = -10;
                     ha = u.ads();
                 }
                 else
@@ -704,7 +704,7 @@ namespace ListUpdaterEngine
             // Otherwise the earlier status and message are kept.
             if (HasBlockingWarnings && ha == "")
             {
-                bWxRE = -10;
+                ResultNumber = -10;
                 ha = u.adx();
                 ha += u.aox();
             }
@@ -722,19 +722,19 @@ namespace ListUpdaterEngine
                         lw();
                     }
                     lq(fe, MetadataValidationMessage);
-                    xmw2z = kp(xmw2z, string.Concat(u.adz(), MetadataValidationMessage));
+                    ResultRemarks = kp(ResultRemarks, string.Concat(u.adz(), MetadataValidationMessage));
                 }
                 if (ec)
                 {
-                    if (xmw2z != string.Empty && !xmw2z.EndsWith(u.acn()))
+                    if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(u.acn()))
                     {
-                        xmw2z += u.aco();
+                        ResultRemarks += u.aco();
                     }
-                    xmw2z = string.Concat(xmw2z, u.aea(), fd);
+                    ResultRemarks = string.Concat(ResultRemarks, u.aea(), fd);
                 }
                 if (approvalStatusError != "")
                 {
-                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), approvalStatusError));
+                    ResultRemarks = kp(ResultRemarks, string.Concat(u.aeb(), approvalStatusError));
                 }
                 // Progress is added only on this path and in HandleExistingFile. The empty-table
                 // return below does not add it.
@@ -749,7 +749,7 @@ namespace ListUpdaterEngine
             if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
                 rNk5c != null && rNk5c.Rows.Count <= 0)
             {
-                bWxRE = 20;
+                ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
                 ZmeCY();
@@ -836,13 +836,13 @@ namespace ListUpdaterEngine
             {
                 if (ruleResult == MetadataRuleValidationResult.ErrorOccurred)
                 {
-                    bWxRE = -704;
+                    ResultNumber = -704;
                     ha = isDeleteAction ? u.adm() : u.adn();
-                    xmw2z = umLokZ ? ruleMessage : fy;
+                    ResultRemarks = umLokZ ? ruleMessage : fy;
                 }
                 else
                 {
-                    bWxRE = 20;
+                    ResultNumber = 20;
                     ha = isDeleteAction ? u.ado() : u.adp();
                     hl++;
                 }
@@ -864,7 +864,7 @@ namespace ListUpdaterEngine
             {
                 if (ha == "")
                 {
-                    bWxRE = -10;
+                    ResultNumber = -10;
                     ha = u.ads();
                 }
                 else
@@ -878,7 +878,7 @@ namespace ListUpdaterEngine
             {
                 if (ha == "")
                 {
-                    bWxRE = -10;
+                    ResultNumber = -10;
                     ha = u.ads();
                 }
                 else
@@ -890,7 +890,7 @@ namespace ListUpdaterEngine
 
             if (HasBlockingWarnings && ha == "")
             {
-                bWxRE = -10;
+                ResultNumber = -10;
                 ha = u.adx();
                 ha += u.aot();
             }
@@ -905,19 +905,19 @@ namespace ListUpdaterEngine
                         lw();
                     }
                     lq(fe, MetadataValidationMessage);
-                    xmw2z = kp(xmw2z, string.Concat(u.adz(), MetadataValidationMessage));
+                    ResultRemarks = kp(ResultRemarks, string.Concat(u.adz(), MetadataValidationMessage));
                 }
                 if (ec)
                 {
-                    if (xmw2z != string.Empty && !xmw2z.EndsWith(u.acn()))
+                    if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(u.acn()))
                     {
-                        xmw2z += u.aco();
+                        ResultRemarks += u.aco();
                     }
-                    xmw2z = string.Concat(xmw2z, u.aea(), fd);
+                    ResultRemarks = string.Concat(ResultRemarks, u.aea(), fd);
                 }
                 if (approvalStatusError != "")
                 {
-                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), approvalStatusError));
+                    ResultRemarks = kp(ResultRemarks, string.Concat(u.aeb(), approvalStatusError));
                 }
                 awv += progress;
                 ZmeCY();
@@ -928,7 +928,7 @@ namespace ListUpdaterEngine
             if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
                 rNk5c != null && rNk5c.Rows.Count <= 0)
             {
-                bWxRE = 20;
+                ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
                 ZmeCY();
@@ -960,7 +960,7 @@ namespace ListUpdaterEngine
             if (!file.__ncaf97de34d89f8a7e0b0c006())
             {
                 ee = true;
-                bWxRE = 1;
+                ResultNumber = 1;
                 ha = u.aoh();
                 return true;
             }
@@ -974,10 +974,10 @@ namespace ListUpdaterEngine
                 {
                     case ExistingFileSettingsOptions.DontOverwrite:
                         // DontOverwrite returns true with status 2 and adds the progress share.
-                        // The caller has to use bWxRE to avoid writing the file.
+                        // The caller has to use ResultNumber to avoid writing the file.
                         if (file.__ncaf97de34d89f8a7e0b0c006())
                         {
-                            bWxRE = 2;
+                            ResultNumber = 2;
                             awv += progress;
                             eaBt();
                             return true;
@@ -991,15 +991,15 @@ namespace ListUpdaterEngine
                             // fails, and is then put in front of the existing details.
                             if (file.__n3a58cf484cbab43c1b6169c8() && file.__nc5d083ef33fc02f11b0e801c().Count > 0 && !je(file))
                             {
-                                checkedOutMessage = string.Concat(xmw2z, string.Format(u.aom(), file.__n9c8149752d0f8225007932f0()));
+                                checkedOutMessage = string.Concat(ResultRemarks, string.Format(u.aom(), file.__n9c8149752d0f8225007932f0()));
                             }
                             if (!jh(file))
                             {
-                                bWxRE = -3;
+                                ResultNumber = -3;
                                 ha = u.aon();
                                 if (checkedOutMessage != "")
                                 {
-                                    xmw2z = string.Concat(checkedOutMessage, u.aco(), xmw2z);
+                                    ResultRemarks = string.Concat(checkedOutMessage, u.aco(), ResultRemarks);
                                 }
                                 ZmeCY();
                                 awv += progress;
@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                             // and the status is 3.
                             file.ResetStatus();
                             ed = false;
-                            bWxRE = 3;
+                            ResultNumber = 3;
                             ha = u.aoo();
                         }
                         break;
@@ -1026,7 +1026,7 @@ namespace ListUpdaterEngine
                                     // returns false, unlike DontOverwrite.
                                     if (file.__ncaf97de34d89f8a7e0b0c006())
                                     {
-                                        bWxRE = 2;
+                                        ResultNumber = 2;
                                         ha = u.aop();
                                         hl++;
                                         ZmeCY();
@@ -1036,13 +1036,13 @@ namespace ListUpdaterEngine
                                     }
                                     break;
                                 case CheckedOutUserOptions.Overwrite:
-                                    bWxRE = 3;
+                                    ResultNumber = 3;
                                     ha = u.aoq();
                                     break;
                                 case CheckedOutUserOptions.CheckIn:
                                     if (!jf(file))
                                     {
-                                        bWxRE = -4;
+                                        ResultNumber = -4;
                                         ha = u.aor();
                                         ZmeCY();
                                         awv += progress;
@@ -1051,7 +1051,7 @@ namespace ListUpdaterEngine
                                         return false;
                                     }
                                     file.ResetStatus();
-                                    bWxRE = 1;
+                                    ResultNumber = 1;
                                     ha = u.aos();
                                     break;
                             }
@@ -1065,7 +1065,7 @@ namespace ListUpdaterEngine
             {
                 if (!jf(file))
                 {
-                    bWxRE = -4;
+                    ResultNumber = -4;
                     ha = u.aor();
                     ZmeCY();
                     awv += progress;
@@ -1075,7 +1075,7 @@ namespace ListUpdaterEngine
                 }
                 file.ResetStatus();
             }
-            bWxRE = 1;
+            ResultNumber = 1;
             ha = u.aos();
             return true;
         }
@@ -1089,7 +1089,7 @@ namespace ListUpdaterEngine
             if (!item.__ncaf97de34d89f8a7e0b0c006())
             {
                 ee = true;
-                bWxRE = 1;
+                ResultNumber = 1;
                 ha = u.aol();
             }
             return true;

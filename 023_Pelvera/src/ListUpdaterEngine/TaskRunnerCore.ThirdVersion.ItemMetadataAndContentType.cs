@@ -54,8 +54,8 @@ namespace ListUpdaterEngine {
         }
         
         /// <summary>
-        /// Runs one item through update, delete and folder traversal. Status fields (gy, gz, bWxRE,
-        /// xmw2z, ha, hb) are reset at the start so nothing carries over from the previous item. hj
+        /// Runs one item through update, delete and folder traversal. Status fields (gy, gz, ResultNumber,
+        /// ResultRemarks, ha, hb) are reset at the start so nothing carries over from the previous item. hj
         /// counts every call and hk counts only successful updates. Returns false to stop the
         /// caller when a delete or folder option says this item ends the run.
         /// </summary>
@@ -67,8 +67,8 @@ namespace ListUpdaterEngine {
             __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file = null;
             this.gy = u.aiy();
             this.gz = item.__na125081a0ea7a5c88b26f709();
-            this.bWxRE = 0;
-            this.xmw2z = "";
+            this.ResultNumber = 0;
+            this.ResultRemarks = "";
             this.ha = "";
             this.hb = System.DateTime.Now;
             this.eaBt();
@@ -85,7 +85,7 @@ namespace ListUpdaterEngine {
                 {
                     // 1 means processed. The failure paths below overwrite it with -800, so a
                     // later status always wins over this one.
-                    this.bWxRE = 1;
+                    this.ResultNumber = 1;
                     errorMessage = string.Empty;
                     // Both ea and ec must be false for a real update. When only ec is set, the
                     // item is marked failed below without touching the server.
@@ -161,8 +161,8 @@ namespace ListUpdaterEngine {
                         finally
                         {
                             // The counters are settled in finally so they run on both the normal
-                            // and the exception path. An empty message is not appended to xmw2z,
-                            // so a plain false from D9k1V leaves xmw2z unchanged.
+                            // and the exception path. An empty message is not appended to ResultRemarks,
+                            // so a plain false from D9k1V leaves ResultRemarks unchanged.
                             if (success == true)
                             {
                                 this.hk++;
@@ -170,11 +170,11 @@ namespace ListUpdaterEngine {
                             }
                             else
                             {
-                                this.bWxRE = -800;
+                                this.ResultNumber = -800;
                                 this.ha = u.ajb();
                                 if ((errorMessage != string.Empty))
                                 {
-                                    this.xmw2z = this.kp(errorMessage, this.xmw2z);
+                                    this.ResultRemarks = this.kp(errorMessage, this.ResultRemarks);
                                 }
                             }
                         }
@@ -185,7 +185,7 @@ namespace ListUpdaterEngine {
                         // item is marked failed.
                         if ((this.ea == false))
                         {
-                            this.bWxRE = -800;
+                            this.ResultNumber = -800;
                             this.ha = u.ajb();
                         }
                     }
@@ -200,18 +200,18 @@ namespace ListUpdaterEngine {
                             this.lw();
                         }
                         this.lq(this.fe, this.MetadataValidationMessage);
-                        this.xmw2z = this.kp(this.xmw2z, (u.adz() + this.MetadataValidationMessage));
+                        this.ResultRemarks = this.kp(this.ResultRemarks, (u.adz() + this.MetadataValidationMessage));
                     }
                     if ((this.ec == true))
                     {
-                        // A separator is added only when xmw2z already has text and does not yet
+                        // A separator is added only when ResultRemarks already has text and does not yet
                         // end with one. This keeps a single separator before fd is appended.
-                        if (((this.xmw2z != string.Empty) 
-                                    && (this.xmw2z.EndsWith(u.acn()) == false)))
+                        if (((this.ResultRemarks != string.Empty) 
+                                    && (this.ResultRemarks.EndsWith(u.acn()) == false)))
                         {
-                            this.xmw2z = (this.xmw2z + u.aco());
+                            this.ResultRemarks = (this.ResultRemarks + u.aco());
                         }
-                        this.xmw2z = (this.xmw2z + (u.aea() + this.fd));
+                        this.ResultRemarks = (this.ResultRemarks + (u.aea() + this.fd));
                     }
                     // ZmeCY is called only for real updates, so the updateItem false case produces
                     // no entry from this point.
@@ -236,9 +236,9 @@ namespace ListUpdaterEngine {
                         }
                         else
                         {
-                            this.bWxRE = -800;
+                            this.ResultNumber = -800;
                             this.ha = u.ajc();
-                            this.xmw2z = u.ajd();
+                            this.ResultRemarks = u.ajd();
                             this.ZmeCY();
                         }
                     }
@@ -310,9 +310,9 @@ namespace ListUpdaterEngine {
                 }
                 else
                 {
-                    this.bWxRE = -800;
+                    this.ResultNumber = -800;
                     this.ha = u.ajc();
-                    this.xmw2z = u.ajd();
+                    this.ResultRemarks = u.ajd();
                     this.ZmeCY();
                 }
             }

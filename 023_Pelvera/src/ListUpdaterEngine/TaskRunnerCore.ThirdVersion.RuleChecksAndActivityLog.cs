@@ -460,7 +460,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                if (gr == bWxRE)
+                if (gr == ResultNumber)
                 {
                     // L5xk8Z is 0 at the first occurrence of an error and goes up by one on each
                     // repeat. So this turns false on the 1001st consecutive occurrence of the same
@@ -492,22 +492,22 @@ namespace ListUpdaterEngine
                 // Only errors listed in fl.ErrorNumbers are counted, and only while
                 // fl.Metadata.CountAsError holds. Any other result restarts the count at this
                 // error.
-                if (fl.ErrorNumbers.Contains(bWxRE))
+                if (fl.ErrorNumbers.Contains(ResultNumber))
                 {
-                    if (gr == bWxRE && fl.Metadata.CountAsError)
+                    if (gr == ResultNumber && fl.Metadata.CountAsError)
                     {
                         L5xk8Z++;
                     }
                     else
                     {
                         L5xk8Z = 0;
-                        gr = bWxRE;
+                        gr = ResultNumber;
                     }
                 }
                 else
                 {
                     L5xk8Z = 0;
-                    gr = bWxRE;
+                    gr = ResultNumber;
                 }
 
             }
@@ -590,13 +590,13 @@ namespace ListUpdaterEngine
                 if (gj != null)
                 {
                     gj.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z),  
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),  
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gj.Flush();
 
                     // A negative result code or any message text counts as a failure. Such an item
                     // is written to both the progress file and the failure file.
-                    if ((bWxRE < 0) || (xmw2z != string.Empty))
+                    if ((ResultNumber < 0) || (ResultRemarks != string.Empty))
                     {
                         HFGYp++;
                         MUwWw++;
@@ -617,7 +617,7 @@ namespace ListUpdaterEngine
                     // The message and remark are cleared after the line is written so they do not
                     // carry over to the next item.
                     ha = string.Empty;
-                    xmw2z = string.Empty;
+                    ResultRemarks = string.Empty;
                 }
             }
             catch (Exception ex)
@@ -642,7 +642,7 @@ namespace ListUpdaterEngine
                 if (gk != null)
                 {
                     gk.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z), 
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), 
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gk.Flush();
                 }
@@ -720,7 +720,7 @@ namespace ListUpdaterEngine
             ho = 0;
             HFGYp = 0;
             zU60U = TaskRunnerCore.UpdateResult.Incomplete;
-            xmw2z = "";
+            ResultRemarks = "";
             ha = "";
             // The start time of the item is taken from local time.
             hb = DateTime.Now;
@@ -970,14 +970,14 @@ namespace ListUpdaterEngine
         {
             // The value -5 is negative, so ZmeCY always treats this as a failure and writes it to
             // the failure file.
-            bWxRE = -5;
+            ResultNumber = -5;
             hb = DateTime.Now;
             hc = u.vr();
 
             gz = sourceString;
             hd = "";
 
-            xmw2z = "";
+            ResultRemarks = "";
 
             // When no rule text is given, a default message is built from the column name.
             if (rulefailedString == string.Empty)
@@ -1083,8 +1083,8 @@ namespace ListUpdaterEngine
                                         continue;
                                     }
 
-                                    // This logs a failed rule item and overwrites bWxRE, gz, hd,
-                                    // ha and xmw2z for the current item.
+                                    // This logs a failed rule item and overwrites ResultNumber, gz, hd,
+                                    // ha and ResultRemarks for the current item.
                                     A0qkz(e.__na125081a0ea7a5c88b26f709(), item.ColumnName, "");
                                     UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
                                 }

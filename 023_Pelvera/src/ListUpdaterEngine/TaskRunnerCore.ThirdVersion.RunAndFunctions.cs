@@ -151,7 +151,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Opens the site and list for a URL. For SharePoint Online, on a server other than SP2007,
         /// it also sets the list's batch size and builds the list reader. Returns null on any
-        /// failure, with the SOAP detail or message kept in xmw2z.
+        /// failure, with the SOAP detail or message kept in ResultRemarks.
         /// </summary>
         private __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 processor, SharePointEnvironment environment)
         {
@@ -242,16 +242,16 @@ namespace ListUpdaterEngine
             {
                 // SOAP faults carry the server message in Detail, which is more specific than the
                 // exception message.
-                xmw2z = exSoap.Detail != null ? exSoap.Detail.InnerText : exSoap.Message;
+                ResultRemarks = exSoap.Detail != null ? exSoap.Detail.InnerText : exSoap.Message;
                 ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                     u.acv(),
                     u.ҝ(),
-                    listUrl, xmw2z, exSoap.Message);
+                    listUrl, ResultRemarks, exSoap.Message);
             }
 
             catch (System.Exception ex)
             {
-                xmw2z = ex.Message;
+                ResultRemarks = ex.Message;
                 ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                     u.acv(),
                     u.ҝ(),

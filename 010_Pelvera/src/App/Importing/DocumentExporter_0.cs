@@ -322,7 +322,7 @@ namespace App.Importing
 						logInfo.Tag = Export.Data.ImportMessages.bhi();
 						if (errorText != string.Empty)
 						{
-							logInfo.Category = CombinePath(errorText, xmw2z);
+							logInfo.Category = CombinePath(errorText, ResultRemarks);
 						}
 						if (isCompleted)
 						{

@@ -389,7 +389,7 @@ namespace App.Migration
                     {
                         // Both fields must be set before oJu9V runs.
                         ed = string.Concat(Strings.bpq(), SourceWfDetails.Name, Strings.bpr());
-                        xmw2z = srcAssoListXml;
+                        ResultRemarks = srcAssoListXml;
                         oJu9V();
                         Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.clh(), new object[] { Strings.cli(), SourceWfDetails.Name, srcAssoListXml });
                     }

@@ -290,7 +290,7 @@ namespace App.Migration
                     {
                         // A skip is reported with status 2 before returning, so the item still
                         // shows up in the outcome log.
-                        bWxRE = 2;
+                        ResultNumber = 2;
                         ed = Strings.cit();
                         oJu9V();
                     }
@@ -353,7 +353,7 @@ namespace App.Migration
                             if (created)
                             {
                                 ed = Strings.cmk();
-                                bWxRE = 1;
+                                ResultNumber = 1;
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
                                 ZV65k = targetFile.RpBinZ();
                                 eb = SiteSettings.__na125081a0ea7a5c88b26f709();
@@ -374,7 +374,7 @@ namespace App.Migration
                             }
                             else
                             {
-                                bWxRE = 1;
+                                ResultNumber = 1;
                                 ed = Strings.cml();
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
                                 ZV65k = targetFile.RpBinZ();
@@ -649,7 +649,7 @@ namespace App.Migration
 
                             PendingOperation pending =
                                 new PendingOperation(ea, XdTeeZ, ZV65k, eh, defaultApprovalState, eg, kc,
-                                xmw2z, tZAXpZ);
+                                ResultRemarks, tZAXpZ);
                             Kw9uNZ.Add(pending);
                             kc = string.Empty;
                         }
@@ -663,7 +663,7 @@ namespace App.Migration
                             defaultApprovalState = operation.u1wCR;
                             eg = operation.fvsLKZ;
                             ed = operation.dyo;
-                            bWxRE = operation.IivpQ;
+                            ResultNumber = operation.IivpQ;
                             oJu9V();
                         }
                     }
@@ -695,7 +695,7 @@ namespace App.Migration
                     {
                         PendingOperation pendingOperation =
                             new PendingOperation(ea, XdTeeZ, ZV65k, eh, defaultApprovalState, eg, kc,
-                            xmw2z, tZAXpZ);
+                            ResultRemarks, tZAXpZ);
                         Kw9uNZ.Add(pendingOperation);
                         kc = string.Empty;
                     }
@@ -730,9 +730,9 @@ namespace App.Migration
                 Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.cmc(), ex.Message);
                 // Status -1 together with the exception message are the values oJu9V reports after
                 // isListRuleActive is set below.
-                bWxRE = -1;
+                ResultNumber = -1;
                 ed = Strings.cmw();
-                xmw2z = ex.Message;
+                ResultRemarks = ex.Message;
                 ea = exportItem.__na125081a0ea7a5c88b26f709();
             }
             finally

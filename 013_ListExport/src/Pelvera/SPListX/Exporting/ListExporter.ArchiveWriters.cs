@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting {
                     {
                         result = false;
                         to.mc++;
-                        to.bWxRE = F7qcWOmI.HasWarnings;
+                        to.ResultNumber = F7qcWOmI.HasWarnings;
                         to.kx = "File already exists";
                     }
 
@@ -333,8 +333,8 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    this.owner.bWxRE = F7qcWOmI.Error;
-                    this.owner.xmw2z = bg.adr();
+                    this.owner.ResultNumber = F7qcWOmI.Error;
+                    this.owner.ResultRemarks = bg.adr();
                     this.owner.kx = bg.acy();
                     __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ads(), ex.Message);
                 }
@@ -686,7 +686,7 @@ namespace Pelvera.SPListX.Exporting {
                                 else
                                 {
                                     this.owner.kx = "File Created";
-                                    this.owner.bWxRE = F7qcWOmI.Success;
+                                    this.owner.ResultNumber = F7qcWOmI.Success;
                                 }
                             }
 
@@ -710,8 +710,8 @@ namespace Pelvera.SPListX.Exporting {
                         {
                             // This branch is reached only when the archive is null, meaning
                             // OpenOrCreate failed.
-                            this.owner.bWxRE = F7qcWOmI.NoActionTaken;
-                            this.owner.xmw2z = bg.acx();
+                            this.owner.ResultNumber = F7qcWOmI.NoActionTaken;
+                            this.owner.ResultRemarks = bg.acx();
                             this.owner.kx = bg.acy();
                             this.owner.lj = bg.acz();
                             result = false;
@@ -725,7 +725,7 @@ namespace Pelvera.SPListX.Exporting {
                         // the skip count.
                         this.owner.jg = true;
                         this.owner.mc++;
-                        this.owner.bWxRE = F7qcWOmI.HasWarnings;
+                        this.owner.ResultNumber = F7qcWOmI.HasWarnings;
                         this.owner.kx = "File already exists";
                     }
 
@@ -734,7 +734,7 @@ namespace Pelvera.SPListX.Exporting {
                 catch (Exception ex)
                 {
                     result = false;
-                    this.owner.bWxRE = F7qcWOmI.Error;
+                    this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "File(s) Cannot Export";
                     __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adi(), ex.Message);
                 }
@@ -784,7 +784,7 @@ namespace Pelvera.SPListX.Exporting {
                                 else
                                 {
                                     this.owner.kx = "Attachment Created";
-                                    this.owner.bWxRE = F7qcWOmI.Success;
+                                    this.owner.ResultNumber = F7qcWOmI.Success;
                                 }
                             }
 
@@ -805,8 +805,8 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         else
                         {
-                            this.owner.bWxRE = F7qcWOmI.NoActionTaken;
-                            this.owner.xmw2z = bg.acx();
+                            this.owner.ResultNumber = F7qcWOmI.NoActionTaken;
+                            this.owner.ResultRemarks = bg.acx();
                             this.owner.kx = bg.acy();
                             this.owner.lj = bg.acz();
                         }
@@ -816,7 +816,7 @@ namespace Pelvera.SPListX.Exporting {
                     {
                         // A skipped attachment sets jg false and does not increase the skip count.
                         this.owner.jg = false;
-                        this.owner.bWxRE = F7qcWOmI.HasWarnings;
+                        this.owner.ResultNumber = F7qcWOmI.HasWarnings;
                         this.owner.kx = "Attachment(s) already exists";
                     }
 
@@ -825,7 +825,7 @@ namespace Pelvera.SPListX.Exporting {
                 catch (Exception ex)
                 {
                     result = false;
-                    this.owner.bWxRE = F7qcWOmI.Error;
+                    this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "Attachment(s) Cannot Export";
                     __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adc(), ex.Message);
                 }

@@ -359,9 +359,9 @@ namespace Pelvera.SPListX.Exporting
                         // The error code, message and detail are set on the collector before the
                         // finally block runs, so mj.it() sees them when it is called.
                         resultsPersisted = false;                        
-                        mj.bWxRE = -11;
+                        mj.ResultNumber = -11;
                         mj.ec = b.ar.vf();
-                        mj.xmw2z = ex.Message;
+                        mj.ResultRemarks = ex.Message;
 
                         __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
                     }
@@ -713,9 +713,9 @@ namespace Pelvera.SPListX.Exporting
                     catch (Exception ex)
                     {
                         resultsPersisted = false;
-                        mr.bWxRE = -11;
+                        mr.ResultNumber = -11;
                         mr.ec = b.ar.bas();
-                        mr.xmw2z = ex.Message;
+                        mr.ResultRemarks = ex.Message;
 
                         __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
                     }
@@ -1158,9 +1158,9 @@ namespace Pelvera.SPListX.Exporting
                     catch (Exception ex)
                     {
                         resultsPersisted = false;                        
-                        ne.bWxRE = -11;
+                        ne.ResultNumber = -11;
                         ne.ec = b.ar.afn();
-                        ne.xmw2z = ex.Message;
+                        ne.ResultRemarks = ex.Message;
 
                         __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
                     }

@@ -102,8 +102,8 @@ namespace Pelvera.SPListX.Exporting
                             
                             lf = file.BYp5WZ();
                             OOkLy = 0;
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
                             lj = "";
                             kw = "";
                             kx = "";
@@ -232,8 +232,8 @@ namespace Pelvera.SPListX.Exporting
                                                     // The per-row fields are reset on every version so a
                                                     // failure on one version is not reported for the
                                                     // next.
-                                                    bWxRE = 0;
-                                                    xmw2z = "";
+                                                    ResultNumber = 0;
+                                                    ResultRemarks = "";
                                                     lj = "";
                                                     kw = "";
                                                     kx = "";
@@ -332,8 +332,8 @@ namespace Pelvera.SPListX.Exporting
                                                 else
                                                 { 
                                                     jg = true;
-                                                    bWxRE = -7;
-                                                    xmw2z = bg.ayo();
+                                                    ResultNumber = -7;
+                                                    ResultRemarks = bg.ayo();
                                                     kx = bg.adh();
                                                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
                                                     return;
@@ -364,8 +364,8 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Resets the row fields from the version loop before the latest
                                 // copy is processed.
-                                bWxRE = 0;
-                                xmw2z = "";
+                                ResultNumber = 0;
+                                ResultRemarks = "";
                                 kw = "";
                                 lj = "";
                                 kx = "";
@@ -486,7 +486,7 @@ namespace Pelvera.SPListX.Exporting
 
                                                 // po runs only when the status code is 1 at this
                                                 // point, which depends on what the writers set.
-                                                if (bWxRE == 1)
+                                                if (ResultNumber == 1)
                                                 {
                                                     po(file.__na125081a0ea7a5c88b26f709(), la, kb, file.__nb51a80b70327edd44be69cbd().ToString());
                                                 }
@@ -527,9 +527,9 @@ namespace Pelvera.SPListX.Exporting
                                 if (!string.IsNullOrEmpty(hl))
                                 {
                                     isSkipped = false;
-                                    bWxRE = -4;
+                                    ResultNumber = -4;
                                     kx = bg.ayf();
-                                    xmw2z = hl;
+                                    ResultRemarks = hl;
                                 }
                                 else if (string.IsNullOrEmpty(kx))
                                 {
@@ -549,8 +549,8 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             isWritten = false;
-                            bWxRE = -7;
-                            xmw2z = ex.Message;
+                            ResultNumber = -7;
+                            ResultRemarks = ex.Message;
                             kx = bg.adh();
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
                         }
@@ -577,8 +577,8 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     isWritten = false;
-                    bWxRE = -7;
-                    xmw2z = ex.Message;
+                    ResultNumber = -7;
+                    ResultRemarks = ex.Message;
                     kx = bg.adh();
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ays(), ex.Message);
                 }
@@ -687,8 +687,8 @@ namespace Pelvera.SPListX.Exporting
                     }
 
 
-                    bWxRE = 0;
-                    xmw2z = "";
+                    ResultNumber = 0;
+                    ResultRemarks = "";
                     kw = "";
                     kx = "";
                     la = System.DateTime.Now;
@@ -741,8 +741,8 @@ namespace Pelvera.SPListX.Exporting
                                             kt = version.__ne4c57ab5376b93f4b1464415().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                                             lf = pj(item);
                                             OOkLy = 0;
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
                                             kw = "";
                                             kx = "";
                                             lc = bg.aek();
@@ -932,9 +932,9 @@ namespace Pelvera.SPListX.Exporting
                         mc += 1;
                         if (!string.IsNullOrEmpty(hl))
                         {
-                            bWxRE = -4;
+                            ResultNumber = -4;
                             kx = bg.ayf();
-                            xmw2z = hl;
+                            ResultRemarks = hl;
                         }
                         else if (string.IsNullOrEmpty(kx))
                         {
@@ -950,8 +950,8 @@ namespace Pelvera.SPListX.Exporting
                         jg = true;
                         // -700 marks a failure in a list item, as distinct from the -7 used for
                         // documents.
-                        bWxRE = -700;
-                        xmw2z = ex.Message;
+                        ResultNumber = -700;
+                        ResultRemarks = ex.Message;
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ayh(), ex.Message);
                     }
                     finally
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && currentList.__n44743630dc4ac83e8f128480() != 1)    
                          {
 
-                            if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && bWxRE == 1)
+                            if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
                             {
                              
                                 if (isNested == false)

@@ -123,8 +123,8 @@ namespace Pelvera.SPListX.Exporting
                     this.lf = location.BYp5WZ();
                     //Set the default progress values
                     this.OOkLy = 1;
-                    this.xmw2z = "";
-                    this.bWxRE = 0;
+                    this.ResultRemarks = "";
+                    this.ResultNumber = 0;
                     this.kw = "";
                     this.kx = "";
                     // lc and ld both start from the same default value before the progress
@@ -196,9 +196,9 @@ namespace Pelvera.SPListX.Exporting
                                 if (!string.IsNullOrEmpty(hl))
                                 {
                                     filterFailed = true;
-                                    bWxRE = -4;
+                                    ResultNumber = -4;
                                     kx = bg.aoz();
-                                    xmw2z = ou(bg.apa(), hl);
+                                    ResultRemarks = ou(bg.apa(), hl);
                                     this.lj = string.Concat(bg.apb(), location.xmaZdZ().__na125081a0ea7a5c88b26f709(), bg.apc());
                                     lw = 0;
                                 }
@@ -218,7 +218,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        bWxRE = 0;
+                                        ResultNumber = 0;
                                         ku = "";
                                         kx = bg.ape();
                                     }

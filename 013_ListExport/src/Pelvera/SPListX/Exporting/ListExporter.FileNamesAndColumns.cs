@@ -202,8 +202,8 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// Unlike the other name builders, a failure here also sets the shared status code
 				// and message, so the caller can see it.
-				bWxRE = -700;
-				xmw2z = ex.Message;
+				ResultNumber = -700;
+				ResultRemarks = ex.Message;
 				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bbd(), ex.Message);
 			}
@@ -327,8 +327,8 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception sourceEx)
 						{
 							//	Log the error message and continue the iteration
-							bWxRE = -1;
-							xmw2z = be.bad();
+							ResultNumber = -1;
+							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
 							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
@@ -355,8 +355,8 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception sourceEx)
 						{
 							//	Log the error message and continue the iteration
-							bWxRE = -1;
-							xmw2z = be.bad();
+							ResultNumber = -1;
+							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
 							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
@@ -378,7 +378,7 @@ namespace Pelvera.SPListX.Exporting
 					if (!a.ai.vv(fileName))
 					{
 						fileMode = FileMode.CreateNew;
-						bWxRE = 1;
+						ResultNumber = 1;
 						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
 							dt = be.akm();
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
 					else
 					{
 						fileMode = FileMode.Truncate;
-						bWxRE = 3;
+						ResultNumber = 3;
 					}
 
 					try
@@ -452,17 +452,17 @@ namespace Pelvera.SPListX.Exporting
 								}
 								else
 								{
-									bWxRE = -1;
+									ResultNumber = -1;
 									dt = be.bai();
-									xmw2z = be.bad();
+									ResultRemarks = be.bad();
 									ef = be.aiz();
 								}
 							}
 							catch (Exception ex)
 							{
-								bWxRE = -1;
+								ResultNumber = -1;
 								dt = be.bai();
-								xmw2z = be.bad();
+								ResultRemarks = be.bad();
 								ef = be.aiz();
 								writeSuccessful = false;
 								nc5jg = true;
@@ -475,9 +475,9 @@ namespace Pelvera.SPListX.Exporting
 					}
 					catch (System.ArgumentException argEx)
 					{
-						bWxRE = -1;
+						ResultNumber = -1;
 						dt = be.bai();
-						xmw2z = be.bak();
+						ResultRemarks = be.bak();
 						ef = be.aiz();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bal(), fileName, argEx.Message);
@@ -485,9 +485,9 @@ namespace Pelvera.SPListX.Exporting
 					}
 					catch (System.IO.PathTooLongException ptooLongEx)
 					{
-						bWxRE = -1;
+						ResultNumber = -1;
 						dt = be.bai();
-						xmw2z = be.ban();
+						ResultRemarks = be.ban();
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.bao(), fileName, ptooLongEx.Message);
@@ -498,17 +498,17 @@ namespace Pelvera.SPListX.Exporting
 					{
 						// An access error on a new file gets its own code (-2), which tells it
 						// apart from a failure while overwriting.
-						if (bWxRE == 1)
+						if (ResultNumber == 1)
 						{
-							bWxRE = -2;
+							ResultNumber = -2;
 						}
 						else
 						{
-							bWxRE = -1;
+							ResultNumber = -1;
 						}
 
 						dt = be.bai();
-						xmw2z = be.bap();
+						ResultRemarks = be.bap();
 						int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(accessEx);
 						writeSuccessful = false;
 						ef = be.aiz();
@@ -518,9 +518,9 @@ namespace Pelvera.SPListX.Exporting
 					}
 					catch (System.IO.IOException ioEx)
 					{
-						bWxRE = -3;
+						ResultNumber = -3;
 						dt = be.bai();
-						xmw2z = be.bar();
+						ResultRemarks = be.bar();
 						int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(ioEx);
 						writeSuccessful = false;
 						ef = be.aiz();
@@ -530,8 +530,8 @@ namespace Pelvera.SPListX.Exporting
 					}
 					catch (System.OutOfMemoryException memEx)
 					{
-						bWxRE = -1;
-						xmw2z = be.bat();
+						ResultNumber = -1;
+						ResultRemarks = be.bat();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bau(), fileName, memEx.Message);
 						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
@@ -540,8 +540,8 @@ namespace Pelvera.SPListX.Exporting
 					}
 					catch (Exception ex)
 					{
-						bWxRE = -1;
-						xmw2z = be.bav();
+						ResultNumber = -1;
+						ResultRemarks = be.bav();
 						string strLogPath = string.Format(be.baw(), fileName, ex.Message);
 						ef = be.aiz();
 						writeSuccessful = false;
@@ -551,9 +551,9 @@ namespace Pelvera.SPListX.Exporting
 					finally
 					{
 						// Change the action and information when the file is truncated.
-						if (bWxRE == 3)
+						if (ResultNumber == 3)
 						{
-							if (string.IsNullOrEmpty(xmw2z))
+							if (string.IsNullOrEmpty(ResultRemarks))
 							{
 								if (currentList.__n44743630dc4ac83e8f128480() == 1)
 								{
@@ -597,8 +597,8 @@ namespace Pelvera.SPListX.Exporting
 			catch (Exception contentReadEx)
 			{
 				//	Log the error message and continue the iteration
-				bWxRE = -1;
-				xmw2z = be.bav();
+				ResultNumber = -1;
+				ResultRemarks = be.bav();
 				ef = be.aiz();
 				writeSuccessful = false;
 				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
@@ -661,7 +661,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// Update the export summary.
-					if (bWxRE == 1)
+					if (ResultNumber == 1)
 					{
 						el += ge;
 						eo += ge;
@@ -684,7 +684,7 @@ namespace Pelvera.SPListX.Exporting
 							}
 						}
 					}
-					else if (bWxRE == 3)
+					else if (ResultNumber == 3)
 					{
 						el += ge;
 						eo += ge;

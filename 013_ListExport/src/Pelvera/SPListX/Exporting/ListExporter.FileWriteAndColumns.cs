@@ -6,8 +6,8 @@ namespace Pelvera.SPListX.Exporting
     public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
-        /// Writes one file or one file version to targetPath and sets the status fields (bWxRE, ec,
-        /// xmw2z, eo) used by the summary report. It returns true only when the content was written
+        /// Writes one file or one file version to targetPath and sets the status fields (ResultNumber, ec,
+        /// ResultRemarks, eo) used by the summary report. It returns true only when the content was written
         /// in full. sourceFile must be one of the two item types; any other type, or null, writes
         /// nothing and returns false.
         /// </summary>
@@ -51,8 +51,8 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (System.Exception ex)
                         {
-                            bWxRE = -1;
-                            xmw2z = b.ar.acv();
+                            ResultNumber = -1;
+                            ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
@@ -78,8 +78,8 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (System.Exception ex)
                         {
-                            bWxRE = -1;
-                            xmw2z = b.ar.acv();
+                            ResultNumber = -1;
+                            ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.acy(), ex.Message, sourceUrl });
@@ -97,7 +97,7 @@ namespace Pelvera.SPListX.Exporting
                     if (a.t.pb(targetPath) == false)
                     {
                         fileMode = System.IO.FileMode.CreateNew;
-                        bWxRE = 1;
+                        ResultNumber = 1;
                         if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
                             ec = b.ar.acz();
@@ -110,7 +110,7 @@ namespace Pelvera.SPListX.Exporting
                     else
                     {
                         fileMode = System.IO.FileMode.Truncate;
-                        bWxRE = 3;
+                        ResultNumber = 3;
                     }
                     try
                     {
@@ -158,17 +158,17 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    bWxRE = -1;
+                                    ResultNumber = -1;
                                     ec = b.ar.adc();
-                                    xmw2z = b.ar.acv();
+                                    ResultRemarks = b.ar.acv();
                                     eo = b.ar.acw();
                                 }
                             }
                             catch (System.Exception retryEx)
                             {
-                                bWxRE = -1;
+                                ResultNumber = -1;
                                 ec = b.ar.adc();
-                                xmw2z = b.ar.acv();
+                                ResultRemarks = b.ar.acv();
                                 eo = b.ar.acw();
                                 isSaved = false;
                                 deleteOnFailure = true;
@@ -180,9 +180,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // An ArgumentException from opening the path is logged to a different log
                         // category from the other failures.
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adf();
+                        ResultRemarks = b.ar.adf();
                         eo = b.ar.acw();
                         isSaved = false;
                         string message = string.Format(b.ar.adg(), new object[] { targetPath, ex.Message });
@@ -190,9 +190,9 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (System.IO.PathTooLongException ex)
                     {
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adi();
+                        ResultRemarks = b.ar.adi();
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adj(), new object[] { targetPath, ex.Message });
@@ -203,16 +203,16 @@ namespace Pelvera.SPListX.Exporting
                         // A status of 1 means the file did not exist and CreateNew was chosen.
                         // Access denied while creating a new file is reported as -2, so it stays
                         // distinct from access denied on an existing file (-1).
-                        if (bWxRE == 1)
+                        if (ResultNumber == 1)
                         {
-                            bWxRE = -2;
+                            ResultNumber = -2;
                         }
                         else
                         {
-                            bWxRE = -1;
+                            ResultNumber = -1;
                         }
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adk();
+                        ResultRemarks = b.ar.adk();
                         // The HRESULT is logged so the exact Win32 cause, such as a sharing
                         // violation or access denied, can be told apart.
                         int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(ex);
@@ -225,9 +225,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Every other IO failure, such as a locked file or a full disk, is
                         // reported as -3, separate from the general -1 code.
-                        bWxRE = -3;
+                        ResultNumber = -3;
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adm();
+                        ResultRemarks = b.ar.adm();
                         int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(ex);
                         isSaved = false;
                         eo = b.ar.acw();
@@ -236,8 +236,8 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (OutOfMemoryException ex)
                     {
-                        bWxRE = -1;
-                        xmw2z = b.ar.ado();
+                        ResultNumber = -1;
+                        ResultRemarks = b.ar.ado();
                         isSaved = false;
                         string message = string.Format(b.ar.adp(), new object[] { targetPath, ex.Message });
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
@@ -245,8 +245,8 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (System.Exception ex)
                     {
-                        bWxRE = -1;
-                        xmw2z = b.ar.adq();
+                        ResultNumber = -1;
+                        ResultRemarks = b.ar.adq();
                         string message = string.Format(b.ar.adr(), new object[] { targetPath, ex.Message });
                         eo = b.ar.acw();
                         isSaved = false;
@@ -256,9 +256,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Status 3 means an existing file was being overwritten. The status text
                         // then depends on whether an error message was set during the attempt.
-                        if (bWxRE == 3)
+                        if (ResultNumber == 3)
                         {
-                            if (string.IsNullOrEmpty(xmw2z) == true)
+                            if (string.IsNullOrEmpty(ResultRemarks) == true)
                             {
                                 if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
@@ -300,8 +300,8 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                bWxRE = -1;
-                xmw2z = b.ar.adq();
+                ResultNumber = -1;
+                ResultRemarks = b.ar.adq();
                 eo = b.ar.acw();
                 isSaved = false;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
@@ -363,7 +363,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Counters move only on success. Case 1 counts a newly created file and case 3
                     // counts an overwrite. gr is added to both size totals in both cases.
-                    switch (bWxRE)
+                    switch (ResultNumber)
                     {
                         case 1:
                             eu += gr;
@@ -860,27 +860,27 @@ namespace Pelvera.SPListX.Exporting
                             // cleared when the row is done.
                             dr = "";
                             MetadataFileWriter.D9k1V();
-                            bWxRE = 1;
+                            ResultNumber = 1;
                             fb++;
                             ec = b.ar.abv();
                         }
                         else
                         {
-                            bWxRE = -1;
+                            ResultNumber = -1;
                             eb = b.ar.ban();
                             ec = b.ar.abw();
                         }
                     }
                     else
                     {
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         eb = b.ar.ban();
                         ec = b.ar.abw();
                     }
                 }
                 catch (System.Exception ex)
                 {
-                    bWxRE = -1;
+                    ResultNumber = -1;
                     ec = b.ar.abw();
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abx(), ex);
                 }
@@ -891,12 +891,12 @@ namespace Pelvera.SPListX.Exporting
             }
             finally
             {
-                // Any message gathered in eb marks the row as failed and is appended to xmw2z,
+                // Any message gathered in eb marks the row as failed and is appended to ResultRemarks,
                 // even when the row itself was written.
                 if (eb != string.Empty)
                 {
                     ec = b.ar.abw();
-                    xmw2z = jr(xmw2z, b.ar.abz() + eb);
+                    ResultRemarks = jr(ResultRemarks, b.ar.abz() + eb);
                 }
             }
         }

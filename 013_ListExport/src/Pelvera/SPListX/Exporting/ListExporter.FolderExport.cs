@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting {
                         // the bg.apu() status unless empty top-level folders are enabled. Every
                         // other case falls back to a package status or the plain status.
                         if (succeeded) {
-                            bWxRE = 1;
+                            ResultNumber = 1;
                             // Reset so that a successful run still returns false. Callers in this
                             // part ignore the return value.
                             succeeded = false;
@@ -358,8 +358,8 @@ namespace Pelvera.SPListX.Exporting {
                             ku = folderPath;
                             lf = list.BYp5WZ();
                             OOkLy = 1;
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
                             kw = "";
                             kx = "";
                             lc = bg.aek();
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
             } finally {
                 if (succeeded) {
-                    bWxRE = 1;
+                    ResultNumber = 1;
                     if (folderCreated) {
                         kx = bg.afp();
                         ld = "";
@@ -426,12 +426,12 @@ namespace Pelvera.SPListX.Exporting {
                         ls = 0d;
                     }
                 } else {
-                    // bWxRE of -1 marks a failed row. The error text is merged into xmw2z through
+                    // ResultNumber of -1 marks a failed row. The error text is merged into ResultRemarks through
                     // ou() and does not overwrite it.
-                    bWxRE = -1;
+                    ResultNumber = -1;
                     kx = bg.apw();
                     if (errorMessage != string.Empty) {
-                        xmw2z = ou(errorMessage, xmw2z);
+                        ResultRemarks = ou(errorMessage, ResultRemarks);
                     }
                 }
             }

@@ -285,8 +285,8 @@ namespace Pelvera.SPListX.Exporting
                     dz = targetPath;
                     ek = folder.BYp5WZ();
                     OOkLy = 1;
-                    bWxRE = 0;
-                    xmw2z = "";
+                    ResultNumber = 0;
+                    ResultRemarks = "";
                     eb = "";
                     ec = "";
                     eh = b.ar.Ѕ();
@@ -378,7 +378,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         if (success)
                                         {
-                                            bWxRE = 1;
+                                            ResultNumber = 1;
                                             success = false;
                                             if (folderCreated)
                                             {
@@ -462,8 +462,8 @@ namespace Pelvera.SPListX.Exporting
                                             dz = targetPath;
                                             ek = listItem.BYp5WZ();
                                             OOkLy = 1;
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
                                             eb = "";
                                             ec = "";
                                             eh = b.ar.Ѕ();
@@ -499,7 +499,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (success)
                                     {
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         if (folderCreated)
                                         {
                                             ec = b.ar.vv();
@@ -544,11 +544,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        bWxRE = -1;
+                                        ResultNumber = -1;
                                         ec = b.ar.wd();
                                         if (errorMessage != string.Empty)
                                         {
-                                            xmw2z = jr(errorMessage, xmw2z);
+                                            ResultRemarks = jr(errorMessage, ResultRemarks);
                                         }
                                     }
                                 }
@@ -559,14 +559,14 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     folderProcessed = true;
                                     ec = b.ar.we();
-                                    xmw2z = jr(b.ar.wf(), ib);
-                                    bWxRE = -4;
+                                    ResultRemarks = jr(b.ar.wf(), ib);
+                                    ResultNumber = -4;
                                     eo = b.ar.wg() + folder.xmaZdZ().__na125081a0ea7a5c88b26f709() + b.ar.wh();
                                     fb = 0;
                                 }
                                 if (string.IsNullOrEmpty(ec))
                                 {
-                                    bWxRE = 0;
+                                    ResultNumber = 0;
                                     dz = "";
                                     ec = b.ar.wi();
                                 }

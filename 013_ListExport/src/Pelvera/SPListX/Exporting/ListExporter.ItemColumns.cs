@@ -751,16 +751,16 @@ namespace Pelvera.SPListX.Exporting
 							}
 							km = "";
 							MetadataFileWriter.D9k1V();
-							bWxRE = 1;
+							ResultNumber = 1;
 							lw++;
 							if (!string.IsNullOrEmpty(z9OHQ.ToString()))
 							{
-								xmw2z = z9OHQ.ToString().TrimStart('.');
+								ResultRemarks = z9OHQ.ToString().TrimStart('.');
 							}
 							// The success status is set only when messages exist, physical files
 							// are off, or the source is not a library. A library file export with
 							// no message keeps its current kx.
-							if (!string.IsNullOrEmpty(xmw2z) || !hw.FileOptions.ExportPhysicalFile || currentList.__n44743630dc4ac83e8f128480() != 1)
+							if (!string.IsNullOrEmpty(ResultRemarks) || !hw.FileOptions.ExportPhysicalFile || currentList.__n44743630dc4ac83e8f128480() != 1)
 							{
 								kx = bg.aev();
 							}
@@ -772,21 +772,21 @@ namespace Pelvera.SPListX.Exporting
 						{
 							// A writer that is not ready, or a missing column table, fails the row
 							// with the avh message and the avi status.
-							bWxRE = -1;
+							ResultNumber = -1;
 							kw = bg.avh();
 							kx = bg.avi();
 						}
 					}
 					else
 					{
-						bWxRE = -1;
+						ResultNumber = -1;
 						kw = bg.avh();
 						kx = bg.avi();
 					}
 				}
 				catch (Exception ex2)
 				{
-					bWxRE = -1;
+					ResultNumber = -1;
 					kx = bg.avi();
 					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avj(), ex2);
 				}
@@ -798,12 +798,12 @@ namespace Pelvera.SPListX.Exporting
 			finally
 			{
 				// Runs even after an exception. Any message collected in kw marks the item with
-				// the avi status and is appended to xmw2z, so a row written with per-column errors
+				// the avi status and is appended to ResultRemarks, so a row written with per-column errors
 				// still reports them.
 				if (kw != string.Empty)
 				{
 					kx = bg.avi();
-					xmw2z = ou(xmw2z, bg.avl() + kw);
+					ResultRemarks = ou(ResultRemarks, bg.avl() + kw);
 				}
 			}
 			return result;

@@ -501,10 +501,10 @@ namespace Pelvera.SPListX.Exporting
                             ? 0
                             : Convert.ToDouble(lc);
                         hr[bg.aku()] = ld;
-                        hr[bg.akw()] = bWxRE;
+                        hr[bg.akw()] = ResultNumber;
                         hr[bg.atr()] = lc;
-                        hr[bg.ats()] = bWxRE;
-                        hr[bg.aip()] = xmw2z;
+                        hr[bg.ats()] = ResultNumber;
+                        hr[bg.aip()] = ResultRemarks;
                         hr[bg.att()] = lj;
                         hr[bg.akx()] = kx;
                         hr[bg.ajm()] = OOkLy;
@@ -578,10 +578,10 @@ namespace Pelvera.SPListX.Exporting
                         dtRow1[bg.atq()] = lItemFileStreamLength;
                         dtRow1[bg.ahx()] = itemUrl;
                         dtRow1[bg.aku()] = ld;
-                        dtRow1[bg.akw()] = bWxRE;
+                        dtRow1[bg.akw()] = ResultNumber;
                         dtRow1[bg.atr()] = lc;
-                        dtRow1[bg.ats()] = bWxRE;
-                        dtRow1[bg.aip()] = xmw2z;
+                        dtRow1[bg.ats()] = ResultNumber;
+                        dtRow1[bg.aip()] = ResultRemarks;
                         dtRow1[bg.att()] = lj;
                         dtRow1[bg.akx()] = kx;
                         dtRow1[bg.ajm()] = OOkLy;

@@ -52,13 +52,13 @@ namespace Pelvera.SPListX.Exporting
                     jy.WriteLine(
                         bg.akk(), IpAddress,
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
 
                     jy.Flush();
-                    // A negative bWxRE or a non-empty xmw2z marks the list as failed. That bumps
+                    // A negative ResultNumber or a non-empty ResultRemarks marks the list as failed. That bumps
                     // both counters, records the web request, refreshes the options row and calls
                     // sLX8l before the track row is saved.
-                    if (bWxRE < 0 || xmw2z != string.Empty)
+                    if (ResultNumber < 0 || ResultRemarks != string.Empty)
                     {
                         HFGYp++;
                         MUwWw++;
@@ -66,13 +66,13 @@ namespace Pelvera.SPListX.Exporting
                         TrackExportOptions();
                         sLX8l();
                     }
-                    // The track row is saved with an Incomplete result and a temporary xmw2z
-                    // value. xmw2z is then cleared and z9OHQ replaced, so the next list starts
+                    // The track row is saved with an Incomplete result and a temporary ResultRemarks
+                    // value. ResultRemarks is then cleared and z9OHQ replaced, so the next list starts
                     // with an empty error and buffer.
                     mh = ExportResult.Incomplete;
-                    xmw2z = bg.akc();
+                    ResultRemarks = bg.akc();
                     SaveTrackFile();
-                    xmw2z = string.Empty;
+                    ResultRemarks = string.Empty;
                     z9OHQ = new StringBuilder();
                 }
             }
@@ -101,7 +101,7 @@ namespace Pelvera.SPListX.Exporting
                     IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx));
                     jz.Flush();
                 }
@@ -255,7 +255,7 @@ namespace Pelvera.SPListX.Exporting
             lf = "";
             OOkLy = 1;
             mh = ExportResult.Incomplete;
-            xmw2z = "";
+            ResultRemarks = "";
             lj = "";
             kw = "";
             kx = "";
@@ -613,14 +613,14 @@ namespace Pelvera.SPListX.Exporting
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
                     ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky);
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
                     ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky};
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky};
                 }
                 S7Jev.AcceptChanges();
                 ke.AcceptChanges();
@@ -651,7 +651,7 @@ namespace Pelvera.SPListX.Exporting
 
         public int UzRRZ
         {
-            set { bWxRE = value; }
+            set { ResultNumber = value; }
         }
 
         public string bqs

@@ -14,7 +14,7 @@ namespace Pelvera.SPListX.Exporting
     {
         /// <summary>
         /// Resolves an address to a remote object. Returns null on any failure, and the failure
-        /// text is left in xmw2z. objectType is reset first, so a caller that receives null still
+        /// text is left in ResultRemarks. objectType is reset first, so a caller that receives null still
         /// sees the reset value and not one left over from a previous call.
         /// </summary>
         private object WLqt4Z(string url, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 session, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType)
@@ -43,11 +43,11 @@ namespace Pelvera.SPListX.Exporting
                     // For SOAP faults, the detail element carries the server's own error text,
                     // which is often more specific than the exception message. It is logged
                     // together with the message.
-                    xmw2z = soapException.Detail.InnerText;
+                    ResultRemarks = soapException.Detail.InnerText;
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
                     {
                         url,
-                        xmw2z,
+                        ResultRemarks,
                         soapException.Message
                     });
                 }
@@ -55,7 +55,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception exception)
             {
                 {
-                    xmw2z = exception.Message;
+                    ResultRemarks = exception.Message;
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
                     {
                         url,
@@ -1012,7 +1012,7 @@ namespace Pelvera.SPListX.Exporting
                     finally
                     {
                         // This is in finally so that a non-empty Eeava message is recorded even if
-                        // building the map failed. xmw2z is set again after rb, so the same text
+                        // building the map failed. ResultRemarks is set again after rb, so the same text
                         // reaches pq.
                         if (!string.IsNullOrEmpty(le))
                         {
@@ -1021,11 +1021,11 @@ namespace Pelvera.SPListX.Exporting
                                 OOkLy = 1;
                                 kt = list.__na125081a0ea7a5c88b26f709();
                                 E1WXf = list.__na125081a0ea7a5c88b26f709();
-                                bWxRE = 1;
-                                xmw2z = le;
+                                ResultNumber = 1;
+                                ResultRemarks = le;
                                 lj = string.Concat(bg.azd(), list.__na125081a0ea7a5c88b26f709(), bg.ο());
                                 rb();
-                                xmw2z = le;
+                                ResultRemarks = le;
                                 pq(E1WXf, ku, 0.0, 0.0, 0.0, 0.0);
                             }
                         }

@@ -125,7 +125,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					// A value of 1 marks the row as written; the download code uses 1 for success
 					// and negative values for failures.
-					st.bWxRE = 1;
+					st.ResultNumber = 1;
 				}
 				catch (Exception caught)
 				{

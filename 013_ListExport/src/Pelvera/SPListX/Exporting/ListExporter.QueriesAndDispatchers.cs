@@ -480,9 +480,9 @@ namespace Pelvera.SPListX.Exporting
                         // The error code -11 and the two messages are stored on the runner before
                         // logging, so they describe the most recent failing item.
                         isSucceed = false;
-                        tx.bWxRE = -11;
+                        tx.ResultNumber = -11;
                         tx.kx = bg.abd();
-                        tx.xmw2z = exception.Message;
+                        tx.ResultRemarks = exception.Message;
 
                         __n0f2a9dcd9667be9004505617
                                      .GetErrorLogWriter()

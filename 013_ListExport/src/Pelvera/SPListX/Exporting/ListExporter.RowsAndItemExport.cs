@@ -391,20 +391,20 @@ namespace Pelvera.SPListX.Exporting
                finally
                {
                    // This sits in finally, so it runs even if building gb failed. A non-empty ej
-                   // is reported as a list-level row with OOkLy and bWxRE at 1.
+                   // is reported as a list-level row with OOkLy and ResultNumber at 1.
                    if(!String.IsNullOrEmpty(this.ej))
                    {
                        this.ek = p_list.BYp5WZ();
                         this.OOkLy = 1;
                        this.dy = p_list.__na125081a0ea7a5c88b26f709();
                        this.E1WXf = p_list.__na125081a0ea7a5c88b26f709();
-                       this.bWxRE = 1;
-                      this.xmw2z = this.ej;
+                       this.ResultNumber = 1;
+                      this.ResultRemarks = this.ej;
                        this.eo = string.Concat(b.ar.agh(), p_list.__na125081a0ea7a5c88b26f709(), b.ar.љ());
                        this.it();
-                       // xmw2z is set again after it() so kl is given ej whatever it() left in the
+                       // ResultRemarks is set again after it() so kl is given ej whatever it() left in the
                        // field.
-                       this.xmw2z = this.ej;
+                       this.ResultRemarks = this.ej;
                        this.kl(this.E1WXf, this.dz, 0d, 0d, 0d, 0d);
                    }
                }
@@ -572,8 +572,8 @@ namespace Pelvera.SPListX.Exporting
                     this.dz = Path.Combine(p_itemExportPath, exportedFileName);
                     this.ek = t_ItemSPListX.BYp5WZ();
                     this.OOkLy = 0;
-                    this.bWxRE = 0;
-                    this.xmw2z = "";
+                    this.ResultNumber = 0;
+                    this.ResultRemarks = "";
                     this.eo = "";
                     this.eb = "";
                     this.ec = "";
@@ -624,8 +624,8 @@ namespace Pelvera.SPListX.Exporting
                                             t_ModifiedTimeVersion = t_versionItemSPListX.zer9I().__nd0fc033fe0615cbd05cb88c8();
                                             // Status fields are cleared so each reported version
                                             // row starts without the previous version's values.
-                                            this.bWxRE = 0;
-                                            this.xmw2z = "";
+                                            this.ResultNumber = 0;
+                                            this.ResultRemarks = "";
                                             this.eo = "";
                                             this.eb = "";
                                             this.ec = "";
@@ -698,7 +698,7 @@ namespace Pelvera.SPListX.Exporting
                                                     else
                                                     {
                                                         fh++;
-                                                        this.bWxRE = 2;
+                                                        this.ResultNumber = 2;
                                                         this.ec = b.ar.afm();
                                                     }
                                                 }
@@ -717,8 +717,8 @@ namespace Pelvera.SPListX.Exporting
                                         else
                                         {
                                             this.gu = true;
-                                            this.bWxRE = -7;
-                                            this.xmw2z = b.ar.afr();
+                                            this.ResultNumber = -7;
+                                            this.ResultRemarks = b.ar.afr();
                                             this.ec = b.ar.afn();
                                             Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afs(), b.ar.afr());
                                             return;
@@ -745,8 +745,8 @@ namespace Pelvera.SPListX.Exporting
                         }
                         // Cleared again so the latest version's row does not inherit the last
                         // version's values.
-                        this.bWxRE = 0;
-                        this.xmw2z = "";
+                        this.ResultNumber = 0;
+                        this.ResultRemarks = "";
                         this.eb = "";
                         this.eo = "";
                         this.ec = "";
@@ -826,8 +826,8 @@ namespace Pelvera.SPListX.Exporting
                                         // change to a folder or naming rule in one place needs the
                                         // same change in the other.
                                         this.kh(t_ItemSPListX.xmaZdZ(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), latestFilePath, p_uniqueId, true);
-                                        // kj runs only when kh leaves bWxRE at 1.
-                                        if (this.bWxRE == 1)
+                                        // kj runs only when kh leaves ResultNumber at 1.
+                                        if (this.ResultNumber == 1)
                                             this.kj(t_ItemSPListX.__na125081a0ea7a5c88b26f709(), this.ef, this.df);
                                         this.ew += 1;
                                     }
@@ -867,9 +867,9 @@ namespace Pelvera.SPListX.Exporting
                         if (!string.IsNullOrEmpty(this.ib))
                         {
                             isRevert = false;
-                            this.bWxRE = -4;
+                            this.ResultNumber = -4;
                             this.ec = b.ar.afg();
-                            this.xmw2z = this.ib;
+                            this.ResultRemarks = this.ib;
                         }
                         else
                         {
@@ -884,8 +884,8 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    this.bWxRE = -7;
-                    this.xmw2z = ex.Message;
+                    this.ResultNumber = -7;
+                    this.ResultRemarks = ex.Message;
                     this.ec = b.ar.afn();
                     Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afu(), ex.Message);
                 }
@@ -904,8 +904,8 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                this.bWxRE = -7;
-                this.xmw2z = ex.Message;
+                this.ResultNumber = -7;
+                this.ResultRemarks = ex.Message;
                 this.ec = b.ar.afn();
                 Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afv(), ex.Message);
             }
@@ -992,7 +992,7 @@ namespace Pelvera.SPListX.Exporting
                    else
                    {
                        fh += 1;
-                       bWxRE = 2;
+                       ResultNumber = 2;
                        this.ec = b.ar.afm();
                    }
                }
@@ -1004,8 +1004,8 @@ namespace Pelvera.SPListX.Exporting
            catch (Exception ex)
            {
                result = false;
-               bWxRE = -7;
-               xmw2z = ex.Message;
+               ResultNumber = -7;
+               ResultRemarks = ex.Message;
                ec = b.ar.afn();
                Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afo(), ex.Message);
            }

@@ -117,8 +117,8 @@ namespace Pelvera.SPListX.Exporting
                     dq = saveDirectory;
                     eb = listItem.BYp5WZ();
                     OOkLy = 1;
-                    bWxRE = 0;
-                    xmw2z = "";
+                    ResultNumber = 0;
+                    ResultRemarks = "";
                     ds = "";
                     dt = "";
                     dy = be.ґ();
@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         if (status)
                                         {
-                                            bWxRE = 1;
+                                            ResultNumber = 1;
                                             // status is reset to false right after use. The
                                             // subfolder try below sets it again, so the check
                                             // before content import sees only that block's
@@ -407,8 +407,8 @@ namespace Pelvera.SPListX.Exporting
                                             dq = saveDirectory;
                                             eb = listItemHasFolderStructureInformationFlag.BYp5WZ();
                                             OOkLy = 1;
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
                                             ds = "";
                                             dt = "";
                                             dy = be.ґ();
@@ -451,7 +451,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     if (status)
                                     {
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
 
                                         if (isFileExceptionOccurred)
                                         {
@@ -502,12 +502,12 @@ namespace Pelvera.SPListX.Exporting
                                     else
                                     {
                                         // -1 marks a failed folder step. The message is merged
-                                        // into xmw2z only when an exception text was captured.
-                                        bWxRE = -1;
+                                        // into ResultRemarks only when an exception text was captured.
+                                        ResultNumber = -1;
                                         dt = be.arx();
                                         if (exceptionMessage != String.Empty)
                                         {
-                                            xmw2z = mr(exceptionMessage, xmw2z);
+                                            ResultRemarks = mr(exceptionMessage, ResultRemarks);
                                         }
                                     }
                                 }
@@ -531,10 +531,10 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     fileCreationReponse = true;
                                     dt = be.aue();
-                                    xmw2z = mr(be.auf(), gd);
+                                    ResultRemarks = mr(be.auf(), gd);
                                     // -4 marks an item skipped because of gd. es is cleared along
                                     // with it.
-                                    bWxRE = -4;
+                                    ResultNumber = -4;
                                     ef = be.aug() + listItem.xmaZdZ().__na125081a0ea7a5c88b26f709() + be.auh();
                                     es = 0;
                                 }
@@ -553,7 +553,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        bWxRE = 0;
+                                        ResultNumber = 0;
                                         dq = "";
                                         dt = be.aqp();
                                     }

@@ -57,7 +57,7 @@ namespace Pelvera.SPListX.Exporting
                     // makes Rows.Add throw, and the catch below would hide it.
                     ZKG82Z = S7Jev.Rows.Add(new object[]{dv, E1WXf.ToLower(), dz,
                         stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb, fc, fd,
-                        NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,xmw2z,fl,ed});
+                        NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,ResultRemarks,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
                     // instead of adding another.
                     TBRI1Z = stringFieldValue;
@@ -70,7 +70,7 @@ namespace Pelvera.SPListX.Exporting
                     // above.
                     ZKG82Z.ItemArray = new object[]{dv, E1WXf.ToLower(), dz,
                     stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb,
-                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,xmw2z,fl,ed};
+                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,ResultRemarks,fl,ed};
                 }
                 // Accepting changes on both the table and its data set before writing means the
                 // XML holds only current values, with no row-state or before-image entries.
@@ -102,7 +102,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         public string azu { set { dw = value; } }
-        public int UzRRZ { set { bWxRE = value; } }
+        public int UzRRZ { set { ResultNumber = value; } }
         /// <summary>
         /// Sets the Site Name
         /// </summary>
@@ -529,10 +529,10 @@ namespace Pelvera.SPListX.Exporting
                         dz = gc;
                         eh = b.ar.Ѕ();
                         ei = b.ar.Ѕ();
-                        xmw2z = string.Empty;
+                        ResultRemarks = string.Empty;
                         eb = string.Empty;
                         ec = string.Empty;
-                        bWxRE = 0;
+                        ResultNumber = 0;
                         Lrplb();
 
                         // A row with an empty path is not exported. Decrementing the counter,
@@ -578,8 +578,8 @@ namespace Pelvera.SPListX.Exporting
                                     try
                                     {
                                         a.u.lDpGfZ(gc);
-                                        bWxRE = 1;
-                                        xmw2z = string.Empty;
+                                        ResultNumber = 1;
+                                        ResultRemarks = string.Empty;
                                         eb = string.Empty;
                                         ec = b.ar.vv();
                                         ei = b.ar.Ѕ();
@@ -588,16 +588,16 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         flag = true;
                                         Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.agr(), gc, exc.Message);
-                                        bWxRE = -2;
-                                        xmw2z = exc.Message;
+                                        ResultNumber = -2;
+                                        ResultRemarks = exc.Message;
                                         ec = b.ar.wd();
                                     }
                                 }
                                 else
                                 {
                                     flag = true;
-                                    bWxRE = -2;
-                                    xmw2z = b.ar.aji();
+                                    ResultNumber = -2;
+                                    ResultRemarks = b.ar.aji();
                                     ec = b.ar.ajj();
                                     eo = b.ar.ajk();
                                 }
@@ -648,8 +648,8 @@ namespace Pelvera.SPListX.Exporting
                                     if (!fz.Metadata.CreateUnavailableFolder)
                                     {
                                         flag = true;
-                                        bWxRE = -2;
-                                        xmw2z = b.ar.ajl();
+                                        ResultNumber = -2;
+                                        ResultRemarks = b.ar.ajl();
                                         ec = b.ar.ajm();
                                         eo = b.ar.ajn();
                                     }
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (fk == 0)
                                         {
                                             currentList = null;
-                                            bWxRE = 1;
+                                            ResultNumber = 1;
                                             string trackStatus = string.Empty;
                                             if (string.IsNullOrEmpty(ec))
                                             {
@@ -718,7 +718,7 @@ namespace Pelvera.SPListX.Exporting
                                         else if (!string.IsNullOrEmpty(QxJ9h))
                                         {
                                             ec = QxJ9h;
-                                            bWxRE = -800;
+                                            ResultNumber = -800;
                                             ja();
                                             SaveTrackingRow();
                                             it();
@@ -762,8 +762,8 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (!string.IsNullOrEmpty(ig))
                                     {
-                                        bWxRE = -500;
-                                        xmw2z = ig;
+                                        ResultNumber = -500;
+                                        ResultRemarks = ig;
                                         ec = b.ar.ajq();
                                         fl = ExportResult.Incomplete;
                                         it();
@@ -772,7 +772,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         ec = b.ar.ajr();
                                         fl = ExportResult.Complete;
                                         eo = b.ar.acw();
@@ -783,15 +783,15 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (!string.IsNullOrEmpty(ib) && sEMdWZ == SearchServiceType.FullTextsearchService)
                                 {
-                                    bWxRE = -101;
+                                    ResultNumber = -101;
                                     ec = b.ar.Θ();
-                                    xmw2z = b.ar.aab();
+                                    ResultRemarks = b.ar.aab();
                                 }
                                 else if (ih != null && ih.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Sp2010 && sEMdWZ == SearchServiceType.RestSearchService)
                                 {
-                                    bWxRE = -900;
+                                    ResultNumber = -900;
                                     ec = b.ar.ajs();
-                                    xmw2z = b.ar.ι();
+                                    ResultRemarks = b.ar.ι();
                                     eo = b.ar.acw();
                                     it();
 
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     ec = QxJ9h;
                                     eo = b.ar.acw();
-                                    bWxRE = -801;
+                                    ResultNumber = -801;
                                     it();
 
                                     kl(E1WXf, dz, 0, 0, 0, 0);
@@ -838,10 +838,10 @@ namespace Pelvera.SPListX.Exporting
                                     if (remoteObject == null || remoteObjectType == RemoteObjectType.Web)
                                     {
                                         listName = currentList == null ? string.Empty : currentList.__n146b601a6eddf6b8feebfbba().__na125081a0ea7a5c88b26f709();
-                                        url = xmw2z == b.ar.aab() ? b.ar.bao() : xmw2z;
+                                        url = ResultRemarks == b.ar.aab() ? b.ar.bao() : ResultRemarks;
                                         eo = b.ar.acw();
-                                        bWxRE = -700;
-                                        xmw2z = url;
+                                        ResultNumber = -700;
+                                        ResultRemarks = url;
                                         ec = b.ar.κ();
                                         ek = string.Empty;
                                         OOkLy = 2;
@@ -933,8 +933,8 @@ namespace Pelvera.SPListX.Exporting
                                             else
                                             {
                                                 listName = string.Empty;
-                                                bWxRE = -700;
-                                                xmw2z = url;
+                                                ResultNumber = -700;
+                                                ResultRemarks = url;
                                                 ec = b.ar.aib();
                                                 it();
                                                 ja();

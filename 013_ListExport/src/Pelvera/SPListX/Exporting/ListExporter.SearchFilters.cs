@@ -448,17 +448,17 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (jw.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPNone)
                         {
-                            this.bWxRE = -900;
+                            this.ResultNumber = -900;
                             this.kx = bg.anu();
-                            this.xmw2z = bg.anv();
+                            this.ResultRemarks = bg.anv();
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                this.xmw2z = ex.Message;
-                this.bWxRE = -500;
+                this.ResultRemarks = ex.Message;
+                this.ResultNumber = -500;
                 this.QxJ9h = bg.anw();
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                     bg.ama(), bg.ant(), ex.Message);

@@ -57,8 +57,8 @@ namespace Pelvera.SPListX.Exporting
 							tc.ld = bg.aek();
 							tc.kv = bg.ael();
 							tc.MB3y8Z = "";
-							tc.bWxRE = 0;
-							tc.xmw2z = "";
+							tc.ResultNumber = 0;
+							tc.ResultRemarks = "";
 							tc.kw = "";
 							tc.kx = "";
 							tc.la = DateTime.Now;
@@ -77,7 +77,7 @@ namespace Pelvera.SPListX.Exporting
 							tc.kx = bg.aem();
 
 							tc.lw++;
-							tc.bWxRE = 1;
+							tc.ResultNumber = 1;
 							tc.rb();
 							tc.pq(tc.E1WXf, tc.ku, 1d, 1d, 0d, 0d);
 
@@ -111,7 +111,7 @@ namespace Pelvera.SPListX.Exporting
 					catch (Exception caught)
 					{
 						// write into log file.
-						tc.bWxRE = -7;
+						tc.ResultNumber = -7;
 						tc.OOkLy = 0;
 						tc.kx = bg.adh();
 						tc.rb();

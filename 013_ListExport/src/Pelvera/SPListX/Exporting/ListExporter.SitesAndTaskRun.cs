@@ -109,8 +109,8 @@ namespace Pelvera.SPListX.Exporting
                                 // and the loop moves on.
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.baq());
                                 currentUrl = string.Empty;
-                                bWxRE = -700;
-                                xmw2z = sourcePath;
+                                ResultNumber = -700;
+                                ResultRemarks = sourcePath;
                                 kx = bg.agj();
                                 lj = bg.agl();
                                 rb();
@@ -252,8 +252,8 @@ namespace Pelvera.SPListX.Exporting
                         E1WXf = KSsPu;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         MB3y8Z = sitePath;
@@ -307,8 +307,8 @@ namespace Pelvera.SPListX.Exporting
                         E1WXf = KSsPu;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         MB3y8Z = sitePath;
@@ -339,7 +339,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (hw.__n092b58ae8835945738faf618() != bg.aex())
                     {
-                        bWxRE = -3;
+                        ResultNumber = -3;
                         kx = bg.bao();
                         rb();
                         pq(E1WXf, ku, 0, 0, 0, 0);
@@ -426,10 +426,10 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (YkOpB == false)
                         {
-                            bWxRE = -700;
+                            ResultNumber = -700;
                             OOkLy = 0;
                             kx = bg.agf();
-                            xmw2z = bg.agg();
+                            ResultRemarks = bg.agg();
                             rb();
                             pq(E1WXf, ku, 0, 0, 0, 0);
                             ri();
@@ -514,8 +514,8 @@ namespace Pelvera.SPListX.Exporting
                         E1WXf = KSsPu;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         if (bqj == true)
@@ -564,8 +564,8 @@ namespace Pelvera.SPListX.Exporting
                         E1WXf = KSsPu;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         if (bqj == true)

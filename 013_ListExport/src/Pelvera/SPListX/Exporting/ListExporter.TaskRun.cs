@@ -89,10 +89,10 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (!YkOpB)
                         {
-                            bWxRE = -700;
+                            ResultNumber = -700;
                             OOkLy = 0;
                             ec = b.ar.ahn();
-                            xmw2z = b.ar.aho();
+                            ResultRemarks = b.ar.aho();
 
                             it();
                             kl(E1WXf, dz, 0, 0, 0, 0);
@@ -192,8 +192,8 @@ namespace Pelvera.SPListX.Exporting
                         E1WXf = KSsPu;
                         dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         eb = "";
                         ec = "";
 
@@ -244,8 +244,8 @@ namespace Pelvera.SPListX.Exporting
                         E1WXf = KSsPu;
                         dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         eb = "";
                         ec = "";
 
@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Looks up ListUrl first through the manager built for it. Only when that returns null
         /// does it fall back to the request manager's own lookup. On error it returns null and
-        /// records the reason in xmw2z.
+        /// records the reason in ResultRemarks.
         /// </summary>
         private object GetRequestObject(String ListUrl, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 requestManager, ref RemoteObjectType objectType)
         {
@@ -643,12 +643,12 @@ namespace Pelvera.SPListX.Exporting
             {
                 // For SOAP faults, the detail text from the server is kept instead of the generic
                 // message.
-                xmw2z = ex.Detail.InnerText;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, xmw2z, ex.Message);
+                ResultRemarks = ex.Detail.InnerText;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ResultRemarks, ex.Message);
             }
             catch (Exception ex)
             {
-                xmw2z = ex.Message;
+                ResultRemarks = ex.Message;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ex.Message);
             }
             finally

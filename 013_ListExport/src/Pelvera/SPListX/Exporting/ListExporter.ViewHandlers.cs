@@ -192,9 +192,9 @@ namespace Pelvera.SPListX.Exporting
 					catch (Exception caught)
 					{
 						success = false;
-						td.bWxRE = -11;
+						td.ResultNumber = -11;
 						td.kx = bg.aee();
-						td.xmw2z = caught.Message;
+						td.ResultRemarks = caught.Message;
 						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), new object[] { caught.Message, caught.StackTrace });
 					}
 					finally
@@ -586,9 +586,9 @@ namespace Pelvera.SPListX.Exporting
 					catch (Exception caught)
 					{
 						success = false;
-						tj.bWxRE = -11;
+						tj.ResultNumber = -11;
 						tj.kx = bg.adz();
-						tj.xmw2z = caught.Message;
+						tj.ResultRemarks = caught.Message;
 						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), caught.Message);
 					}
 					finally

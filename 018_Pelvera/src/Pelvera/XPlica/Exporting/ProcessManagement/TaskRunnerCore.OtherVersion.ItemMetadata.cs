@@ -6,8 +6,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     public partial class TaskRunnerCore:TaskRunnerBase,__neb8e40d572004dcfc5f37f2a.C0mct
     {
         /// <summary>
-        /// Processes one list item and records its outcome: bWxRE holds the status code, cn the
-        /// status text, xmw2z the message, and cs and NNjy9 the running totals. If kr rejects the
+        /// Processes one list item and records its outcome: ResultNumber holds the status code, cn the
+        /// status text, ResultRemarks the message, and cs and NNjy9 the running totals. If kr rejects the
         /// item, only fd is set; progress is not advanced and nothing is reported.
         /// </summary>
         private void kx(string sourceName, double progressStep, bool useUpdatedMessage, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem)
@@ -27,7 +27,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // rather than importing.
                             if (CanAllowToImport)
                             {
-                                bWxRE = -10;
+                                ResultNumber = -10;
                                 cn = s8MOg.p.afg();
                             }
                             else
@@ -47,16 +47,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // they differ only in the status text chosen.
                                     if (succeeded && dr.ItemOptions.Option == 0)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         cn = s8MOg.p.afh();
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
                                     else if (succeeded)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         if (useUpdatedMessage)
                                         {
                                             cn = s8MOg.p.afi();
@@ -66,7 +66,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             cn = s8MOg.p.afp();
                                         }
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
@@ -74,8 +74,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 catch (System.Exception ex)
                                 {
                                     succeeded = false;
-                                    bWxRE = -7;
-                                    xmw2z = ex.Message;
+                                    ResultNumber = -7;
+                                    ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
                                     RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
@@ -90,7 +90,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         else
                         {
                             succeeded = false;
-                            bWxRE = 20;
+                            ResultNumber = 20;
                             cn = s8MOg.p.afl();
                             cz++;
                         }
@@ -98,8 +98,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     catch (System.Exception ex)
                     {
                         succeeded = false;
-                        bWxRE = -7;
-                        xmw2z = ex.Message;
+                        ResultNumber = -7;
+                        ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
                         RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
@@ -120,30 +120,30 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // A separator is added only when there is already a message that
                             // doesn't end with xp, so an empty message never gets a leading
                             // separator.
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adj() + MetadataValidationMessage;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adj() + MetadataValidationMessage;
                             gm(gi, MetadataValidationMessage);
                         }
                         if (fa)
                         {
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adl() + gh;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adl() + gh;
                         }
                         // An approval-status error from jr (approvalStatusError) is merged into the item
                         // message here.
                         if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
+                            ResultRemarks = hq(ResultRemarks, s8MOg.p.afn() + approvalStatusError);
                         }
                         // A successful item that still carries a message gets the afo suffix on
                         // its status text, marking success with warnings.
-                        if (bWxRE > 0 && xmw2z.Trim() != string.Empty)
+                        if (ResultNumber > 0 && ResultRemarks.Trim() != string.Empty)
                         {
                             cn = cn + s8MOg.p.afo();
                         }
@@ -178,7 +178,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             if (CanAllowToImport)
                             {
-                                bWxRE = -10;
+                                ResultNumber = -10;
                                 cn = s8MOg.p.afg();
                             }
                             else
@@ -188,16 +188,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     succeeded = kz(listItem, out cr, out cp);
                                     if (succeeded && dr.ItemOptions.Option == 0)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         cn = s8MOg.p.afh();
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
                                     else if (succeeded)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         if (IsRomWSAccessible)
                                         {
                                             // fr is set by la when the field named Ι is assigned,
@@ -207,7 +207,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                         cn = s8MOg.p.afi();
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
@@ -215,8 +215,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 catch (System.Exception ex)
                                 {
                                     succeeded = false;
-                                    bWxRE = -7;
-                                    xmw2z = ex.Message;
+                                    ResultNumber = -7;
+                                    ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
                                     RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
@@ -232,7 +232,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         else
                         {
                             succeeded = false;
-                            bWxRE = 20;
+                            ResultNumber = 20;
                             cn = s8MOg.p.afl();
                             cz++;
                         }
@@ -240,8 +240,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     catch (System.Exception ex)
                     {
                         succeeded = false;
-                        bWxRE = -7;
-                        xmw2z = ex.Message;
+                        ResultNumber = -7;
+                        ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
                         RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
@@ -255,26 +255,26 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 ea = true;
                                 gs();
                             }
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adj() + MetadataValidationMessage;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adj() + MetadataValidationMessage;
                             gm(gi, MetadataValidationMessage);
                         }
                         if (fa)
                         {
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adl() + gh;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adl() + gh;
                         }
                         if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
+                            ResultRemarks = hq(ResultRemarks, s8MOg.p.afn() + approvalStatusError);
                         }
-                        if (bWxRE > 0 && xmw2z.Trim() != string.Empty)
+                        if (ResultNumber > 0 && ResultRemarks.Trim() != string.Empty)
                         {
                             cn = cn + s8MOg.p.afo();
                         }
@@ -449,9 +449,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.zm(), ex.Message);
                     }
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     cn = s8MOg.p.adi();
-                    xmw2z = errorMessage;
+                    ResultRemarks = errorMessage;
                 }
                 else
                 {
@@ -464,7 +464,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.afe(), ex.Message);
                     }
-                    xmw2z = "";
+                    ResultRemarks = "";
                     cn = s8MOg.p.aff();
                 }
             }
@@ -581,7 +581,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (!lm(listItem))
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afb());
+                            ResultRemarks = hq(ResultRemarks, s8MOg.p.afb());
                         }
                     }
                 }
@@ -603,9 +603,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (!succeeded)
                 {
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     cn = s8MOg.p.adi();
-                    xmw2z = hq(xmw2z, errorMessage);
+                    ResultRemarks = hq(ResultRemarks, errorMessage);
                 }
                 else
                 {
@@ -676,13 +676,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (!succeeded)
                 {
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     cn = s8MOg.p.adi();
-                    xmw2z = errorMessage;
+                    ResultRemarks = errorMessage;
                 }
                 else
                 {
-                    xmw2z = "";
+                    ResultRemarks = "";
                     cn = s8MOg.p.adh();
                 }
             }
