@@ -310,7 +310,7 @@ namespace DocumentImport
                 {
                     if ((!this.ct) || (!this.cu))
                     {
-                        if (this.ooBIY != null)
+                        if (this.ImportedMetadataTable != null)
                         {
                             if ((!cp) || (cq) || (cr))
                             {

@@ -64,20 +64,20 @@ namespace DocumentImport {
             {
                 if (batchMode == Resources.ResourceStrings.ayu())
                 {
-                    if (ooBIY != null)
+                    if (ImportedMetadataTable != null)
                     {
                         EAyJs = FindMetadataRows(KSsPu);
                     }
                 }
                 else if (batchMode == Resources.ResourceStrings.azn())
                 {
-                    if (ooBIY != null)
+                    if (ImportedMetadataTable != null)
                     {
                         if (IsBatchFileCurrent)
                         {
                             // When the batch file is current, its first row is used directly and
                             // no search is made.
-                            EAyJs = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
+                            EAyJs = new global::System.Data.DataRow[] {ImportedMetadataTable.Rows[0]};
                         }
                         else
                         {
@@ -87,13 +87,13 @@ namespace DocumentImport {
                 }
                 else if (batchMode == Resources.ResourceStrings.ª())
                 {
-                    // Unlike the other modes, this one does not test ooBIY for null first, so it
+                    // Unlike the other modes, this one does not test ImportedMetadataTable for null first, so it
                     // needs a loaded table with at least one row.
-                    EAyJs = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
+                    EAyJs = new global::System.Data.DataRow[] {ImportedMetadataTable.Rows[0]};
                 }
             }
             // Only the first matching row is used. Extra matches for the same path are ignored.
-            if (ooBIY != null && EAyJs != null && EAyJs.Length > 0)
+            if (ImportedMetadataTable != null && EAyJs != null && EAyJs.Length > 0)
             {
                 metadataRow = EAyJs[0];
             }
@@ -509,7 +509,7 @@ namespace DocumentImport {
                             int dotIndex = fileName.LastIndexOf(Resources.ResourceStrings.bej());
                             extension = (dotIndex >= 0) ? fileName.Substring(dotIndex) : string.Empty;
                             fileName = (dotIndex >= 0) ? fileName.Substring(0, dotIndex) : fileName;
-                            if (ooBIY!=null && EAyJs!=null && EAyJs.Length > 0)
+                            if (ImportedMetadataTable!=null && EAyJs!=null && EAyJs.Length > 0)
                             {
                                 metadataRow = EAyJs[0];
                             }

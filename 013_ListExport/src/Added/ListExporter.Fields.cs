@@ -650,7 +650,7 @@ namespace ListExport
         private TaskSettings Settings { get { return _taskoptions; } set { _taskoptions = value; } }
         private App.Core.EventPublisher TaskRunnerEventSource;
         private string tempPath;
-        private DataTable XDP31;
+        private DataTable RuleConditionTable;
     }
 }
 

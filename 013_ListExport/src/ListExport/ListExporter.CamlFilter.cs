@@ -13,7 +13,7 @@ namespace ListExport
 	public partial class ListExporter : ExportJobBase, IMetadataTracker, ExportHostModel.IExportCallbacks
 	{
 		/// <summary>
-		/// Adds one typed column to XDP31 for each list column whose display name matches an export
+		/// Adds one typed column to RuleConditionTable for each list column whose display name matches an export
 		/// field. Date columns become DateTime, the two numeric kinds become double, and everything
 		/// else becomes string. A column already present, or one with the excluded internal name,
 		/// is skipped.
@@ -22,7 +22,7 @@ namespace ListExport
 		{
 			try
 			{
-				if (XDP31 != null)
+				if (RuleConditionTable != null)
 				{
 					foreach (FieldNameCollection field in this.he.FieldNameCollection)
 					{
@@ -38,23 +38,23 @@ namespace ListExport
 						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
-							if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.d6vDpZ()))
+							if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != StringTable.ReadStringAt5800Len22() && !this.RuleConditionTable.Columns.Contains(column.d6vDpZ()))
 							{
 								if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.Ү())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(DateTime)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(DateTime)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ҳ())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ReadText0382())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(double)));
 								}
 								else
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(string)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.d6vDpZ(), typeof(string)));
 								}
 							}
 						}
@@ -876,9 +876,9 @@ namespace ListExport
 				this.qFzLeZ.Delete();
 				this.qFzLeZ = null;
 			}
-			if (this.XDP31 != null)
+			if (this.RuleConditionTable != null)
 			{
-				this.XDP31.Rows.Clear();
+				this.RuleConditionTable.Rows.Clear();
 			}
 		}
 
@@ -897,9 +897,9 @@ namespace ListExport
 					this.qFzLeZ.Delete();
 					this.qFzLeZ = null;
 				}
-				if (this.XDP31 != null)
+				if (this.RuleConditionTable != null)
 				{
-					this.XDP31.Rows.Clear();
+					this.RuleConditionTable.Rows.Clear();
 				}
 				this.gc = this.fz.ToString();
 				if (this.gc.Contains(StringTable.ReadText1742()))
@@ -1024,9 +1024,9 @@ namespace ListExport
 					this.qFzLeZ.Delete();
 					this.qFzLeZ = null;
 				}
-				if (this.XDP31 != null)
+				if (this.RuleConditionTable != null)
 				{
-					this.XDP31.Rows.Clear();
+					this.RuleConditionTable.Rows.Clear();
 				}
 				this.gc = this.fz.ToString();
 				if (this.gc.Contains(StringTable.ReadText1642()))

@@ -118,10 +118,10 @@ namespace a
                             // and the date stays at MinValue.
                             if (io != null)
                             {
-                                // The column is looked up on ooBIY, but the value is read from io.
-                                // A configured column name missing from ooBIY produces a message
+                                // The column is looked up on ImportedMetadataTable, but the value is read from io.
+                                // A configured column name missing from ImportedMetadataTable produces a message
                                 // instead of an exception.
-                                if (ooBIY.Columns.Contains(gf.MetadataSettings.FolderCreatedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gf.MetadataSettings.FolderCreatedDate))
                                 {
                                     // ToString runs outside the try, so an exception here is not
                                     // caught by this block.
@@ -292,7 +292,7 @@ namespace a
 
                             if (io != null)
                             {
-                                if (ooBIY.Columns.Contains(gf.MetadataSettings.FolderModifiedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gf.MetadataSettings.FolderModifiedDate))
                                 {
                                     dateText = io[gf.MetadataSettings.FolderModifiedDate].ToString();
                                     System.String columnDateFormat = jm.Lookup.DateFormat + bo.avd() + jm.Lookup.TimeFormat;
@@ -472,7 +472,7 @@ namespace a
 
                             if (io != null)
                             {
-                                if (ooBIY.Columns.Contains(gf.MetadataSettings.DiscussionBoardLastUpdatedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gf.MetadataSettings.DiscussionBoardLastUpdatedDate))
                                 {
                                     dateText = io[gf.MetadataSettings.DiscussionBoardLastUpdatedDate].ToString();
                                     System.String columnDateFormat = jm.Lookup.DateFormat + bo.avd() + jm.Lookup.TimeFormat;
@@ -620,7 +620,7 @@ namespace a
 
                             if (io != null)
                             {
-                                if (ooBIY.Columns.Contains(gf.MetadataSettings.DiscussionBoardLastUpdatedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gf.MetadataSettings.DiscussionBoardLastUpdatedDate))
                                 {
                                     dateText = io[gf.MetadataSettings.DiscussionBoardLastUpdatedDate].ToString();
                                     System.String columnDateFormat = jm.Lookup.DateFormat + bo.avd() + jm.Lookup.TimeFormat;
@@ -788,7 +788,7 @@ namespace a
 
                             if (io != null)
                             {
-                                if (ooBIY.Columns.Contains(gf.MetadataSettings.FileCreatedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gf.MetadataSettings.FileCreatedDate))
                                 {
                                     dateText = io[gf.MetadataSettings.FileCreatedDate].ToString();
                                     System.String columnDateFormat = jm.Lookup.DateFormat + bo.avd() + jm.Lookup.TimeFormat;
@@ -950,7 +950,7 @@ namespace a
 
                             if (io != null)
                             {
-                                if (ooBIY.Columns.Contains(gf.MetadataSettings.FileModifiedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gf.MetadataSettings.FileModifiedDate))
                                 {
                                     dateText = io[gf.MetadataSettings.FileModifiedDate].ToString();
                                     System.String columnDateFormat = jm.Lookup.DateFormat + bo.avd() + jm.Lookup.TimeFormat;

@@ -79,7 +79,7 @@ namespace ListUpdaterEngine
                                 // When the lookup column is missing, an error is recorded but fa
                                 // keeps its value from the previous folder. That stale login is
                                 // then looked up and may overwrite the error below.
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderCreatedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderCreatedBy))
                                 {
                                     this.fa = this.fe[this.fl.Metadata.FolderCreatedBy].ToString();
                                 }
@@ -258,7 +258,7 @@ namespace ListUpdaterEngine
                         case SystemUserUpdateOptions.UseTemplateProperty:
                             if (this.fe != null)
                             {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderModifiedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderModifiedBy))
                                 {
                                     this.Lg3ShZ = this.fe[this.fl.Metadata.FolderModifiedBy].ToString();
                                 }
@@ -616,7 +616,7 @@ namespace ListUpdaterEngine
                         if (this.fe != null)
                         {
                             string lookupContentType = string.Empty;
-                            if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileContentType))
+                            if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileContentType))
                             {
                                 lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
                                 this.rZnm3Z(lookupContentType, ContentTypeSource.LookupFile);
@@ -711,7 +711,7 @@ namespace ListUpdaterEngine
                         case ContentTypeOptions.LookupRowColumnValue:
                             if (this.fe != null)
                             {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderContentType))
                                 {
                                     this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
                                     this.rZnm3Z(this.fc, ContentTypeSource.LookupFile);
@@ -850,7 +850,7 @@ namespace ListUpdaterEngine
                     case ContentTypeOptions.LookupRowColumnValue:
                         if (this.fe != null)
                         {
-                            if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
+                            if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderContentType))
                             {
                                 this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
                                 this.rZnm3Z(this.fc, ContentTypeSource.LookupFile);

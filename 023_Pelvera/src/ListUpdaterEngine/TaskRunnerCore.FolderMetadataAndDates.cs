@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
 					it = array[0];
 					R18Bs(it);
 				}
-				else if (ooBIY != null)
+				else if (ImportedMetadataTable != null)
 				{
 					hi = false;
 					ubryP = true;
@@ -47,7 +47,7 @@ namespace ListUpdaterEngine
 					hi = true;
 					it = array[0];
 				}
-				else if (ooBIY != null)
+				else if (ImportedMetadataTable != null)
 				{
 					hi = false;
 					ubryP = true;
@@ -141,7 +141,7 @@ namespace ListUpdaterEngine
 						case MetadataContentApprovalStatusOptions.MatchingValues:
 							if (array != null && array.Length != 0)
 							{
-								if (ooBIY.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
+								if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
 								{
 									approvalStatusError = mv(array[0][gn.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
 								}
@@ -168,7 +168,7 @@ namespace ListUpdaterEngine
 								iv = "";
 								break;
 							case MetadataApproverCommentOptions.MatchingColumn:
-								if (array != null && array.Length != 0 && ooBIY.Columns.Contains(gn.Metadata.FolderContentApprovalStatusComment))
+								if (array != null && array.Length != 0 && ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusComment))
 								{
 									iv = array[0][gn.Metadata.FolderContentApprovalStatusComment].ToString();
 								}
@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
 			SetErrorOrWarningMessage(_modifiedByErrorDescription, hm);
 			// With no matching row, the prefix chosen depends on whether the item is also being
 			// rejected.
-			if (ubryP && !hi && ooBIY != null)
+			if (ubryP && !hi && ImportedMetadataTable != null)
 			{
 				if (!hf || hh || hg)
 				{
@@ -580,7 +580,7 @@ namespace ListUpdaterEngine
 						qPBhn = DateTime.MinValue;
 						if (it != null)
 						{
-							if (ooBIY.Columns.Contains(gn.Metadata.FolderCreatedDate))
+							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderCreatedDate))
 							{
 								text = it[gn.Metadata.FolderCreatedDate].ToString();
 							}
@@ -770,7 +770,7 @@ namespace ListUpdaterEngine
 						hs = DateTime.Now;
 						if (it != null)
 						{
-							if (ooBIY.Columns.Contains(gn.Metadata.FolderModifiedDate))
+							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderModifiedDate))
 							{
 								text5 = it[gn.Metadata.FolderModifiedDate].ToString();
 							}

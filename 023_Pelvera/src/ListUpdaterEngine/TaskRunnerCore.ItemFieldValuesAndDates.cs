@@ -393,7 +393,7 @@ namespace ListUpdaterEngine
                                 YU5yFZ = DateTime.Now;
                                 if (it != null)
                                 {
-                                    if (ooBIY.Columns.Contains(gn.Metadata.FileCreatedDate))
+                                    if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FileCreatedDate))
                                     {
                                         createdText = it[gn.Metadata.FileCreatedDate].ToString();
                                     }
@@ -579,7 +579,7 @@ namespace ListUpdaterEngine
                                 hp = DateTime.Now;
                                 if (it != null)
                                 {
-                                    if (ooBIY.Columns.Contains(gn.Metadata.FileModifiedDate))
+                                    if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FileModifiedDate))
                                     {
                                         modifiedText = it[gn.Metadata.FileModifiedDate].ToString();
                                     }

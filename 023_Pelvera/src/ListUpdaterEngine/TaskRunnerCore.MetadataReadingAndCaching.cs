@@ -13,14 +13,14 @@ namespace ListUpdaterEngine
                 if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet))
                 {
                     aYoSiZ = b.y.anu();
-                    ooBIY = gn.Lookup.bam;
+                    ImportedMetadataTable = gn.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // && binds tighter than ||, so UseModel alone takes every sheet column, while
                     // UseTemplate takes every column only when the template name matches and
                     // MetadataOption is ImportAll. Every other case goes to the mapping switch.
                     if (gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && gn.Lookup.TemplateName == b.y.anv() && gn.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
                     {
-                        foreach (System.Data.DataColumn dataColumn in ooBIY.Columns)
+                        foreach (System.Data.DataColumn dataColumn in ImportedMetadataTable.Columns)
                         {
                             go.Add(dataColumn);
                         }
@@ -45,7 +45,7 @@ namespace ListUpdaterEngine
                                         sourceColumns.Add(Mappingcolumn.Source);
                                     }
                                 }
-                                foreach (System.Data.DataColumn column in ooBIY.Columns)
+                                foreach (System.Data.DataColumn column in ImportedMetadataTable.Columns)
                                 {
                                     // A sheet column is kept under its own name only when it is
                                     // neither a mapping destination nor the source of an aed
@@ -98,13 +98,13 @@ namespace ListUpdaterEngine
                 if (gn.Lookup.ef(gn.Lookup.MetadataFile, gn.Lookup.MetadataSheet, out rowsCount))
                 {
                     aYoSiZ = b.y.anu();
-                    ooBIY = gn.Lookup.bam;
+                    ImportedMetadataTable = gn.Lookup.bam;
                     go = new System.Collections.Generic.List<System.Data.DataColumn>();
                     // Same precedence as in la: the ImportAll and template-name tests apply only
                     // to the UseTemplate half of the ||.
                     if (gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel || gn.Lookup.MappingOption == Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate && gn.Lookup.TemplateName == b.y.anv() && gn.Lookup.MetadataOption == Pelvera.DocKIT.AllList.Updating.Model.MetadataOptions.ImportAll)
                     {
-                        foreach (System.Data.DataColumn dataColumn in ooBIY.Columns)
+                        foreach (System.Data.DataColumn dataColumn in ImportedMetadataTable.Columns)
                         {
                             go.Add(dataColumn);
                         }
@@ -125,7 +125,7 @@ namespace ListUpdaterEngine
                                         sourceColumns.Add(Mappingcolumn.Source);
                                     }
                                 }
-                                foreach (System.Data.DataColumn column in ooBIY.Columns)
+                                foreach (System.Data.DataColumn column in ImportedMetadataTable.Columns)
                                 {
                                     if (!destinationColumns.Contains(column.ColumnName) && !sourceColumns.Contains(column.ColumnName))
                                     {

@@ -23,25 +23,25 @@ namespace ListUpdaterEngine
     public partial class TaskRunnerCore : n, C0mct
     {
         /// <summary>
-        /// Loads only the current row qFzLeZ into XDP31, then checks whether a row filter matches
+        /// Loads only the current row qFzLeZ into RuleConditionTable, then checks whether a row filter matches
         /// it. Exactly one match gives Satisfied, anything else gives NotSatisfied. ErrorOccurred
-        /// is returned when XDP31 is null, when the mode or action has no filter branch, or when
+        /// is returned when RuleConditionTable is null, when the mode or action has no filter branch, or when
         /// the filter throws.
         /// </summary>
         private MetadataRuleValidationResult kr(out string message)
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
                     // The table must hold only this row, otherwise Select could count matches from
                     // earlier rows.
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         // AcceptChanges leaves the row in the Unchanged state, so the state filter
                         // that Select uses by default still returns it.
                         qFzLeZ.AcceptChanges();
@@ -54,7 +54,7 @@ namespace ListUpdaterEngine
                             // branch runs.
                             if (ga != string.Empty)
                             {
-                                DataRow[] rows = XDP31.Select(ga);
+                                DataRow[] rows = RuleConditionTable.Select(ga);
                                 if ((rows != null) && (rows.Length == 1))
                                 {
                                     result = MetadataRuleValidationResult.Satisfied;
@@ -67,7 +67,7 @@ namespace ListUpdaterEngine
                         }
                         else if (gz == ItemActionOptions.Delete && NcQwL != string.Empty)
                         {
-                            DataRow[] rows = XDP31.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;
@@ -87,11 +87,11 @@ namespace ListUpdaterEngine
                             // depend on ga being non-empty.
                             if (qyHdm)
                             {
-                                rows = XDP31.Select(rowFilter);
+                                rows = RuleConditionTable.Select(rowFilter);
                             }
                             else
                             {
-                                rows = XDP31.Select(ga);
+                                rows = RuleConditionTable.Select(ga);
                             }
                             if ((rows != null) && (rows.Length == 1))
                             {
@@ -122,14 +122,14 @@ namespace ListUpdaterEngine
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         qFzLeZ.AcceptChanges();
                     }
 
@@ -137,7 +137,7 @@ namespace ListUpdaterEngine
                     {
                         if (NcQwL != string.Empty)
                         {
-                            DataRow[] rows = XDP31.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;

@@ -25,18 +25,18 @@ namespace ListUpdaterEngine
                 if (fy || ZISES)
                 {
                     // The table is built only when an update or delete rule uses the import
-                    // condition. If neither does, XDP31 keeps its earlier value and the fill
+                    // condition. If neither does, RuleConditionTable keeps its earlier value and the fill
                     // methods skip it through the same flag check.
-                    XDP31 = new DataTable();
+                    RuleConditionTable = new DataTable();
 
-                    if (ooBIY != null)
+                    if (ImportedMetadataTable != null)
                     {
-                        // Clone copies the column schema of ooBIY but none of its rows. The cloned
+                        // Clone copies the column schema of ImportedMetadataTable but none of its rows. The cloned
                         // imported columns come first, ahead of the built-in columns added below.
                         // R18Bs relies on this order when it copies a source row by position.
-                        XDP31 = ooBIY.Clone();
+                        RuleConditionTable = ImportedMetadataTable.Clone();
 
-                        foreach (DataColumn dc in XDP31.Columns)
+                        foreach (DataColumn dc in RuleConditionTable.Columns)
                         {
                             // Every imported column gets a suffix so its name cannot clash with
                             // the built-in columns added next, which use the plain names.
@@ -46,20 +46,20 @@ namespace ListUpdaterEngine
                     // The columns added below are typed: four DateTime, one double and the rest
                     // string. Values written to them must convert to these types, or the DataRow
                     // setter throws.
-                    XDP31.Columns.Add(new DataColumn(b.y.asq(), typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.y.ass(), typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.y.asr(), typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.y.ast(), typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.y.asu(), typeof(double)));
-                    XDP31.Columns.Add(new DataColumn(b.y.asv(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.asw(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.bcc(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.asx(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.ata(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.asy(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.asz(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.atb(), typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.y.atc(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asq(), typeof(DateTime)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.ass(), typeof(DateTime)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asr(), typeof(DateTime)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.ast(), typeof(DateTime)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asu(), typeof(double)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asv(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asw(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.bcc(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asx(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.ata(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asy(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.asz(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.atb(), typeof(string)));
+                    RuleConditionTable.Columns.Add(new DataColumn(b.y.atc(), typeof(string)));
 
                     #region BENGN
 
@@ -228,7 +228,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
                     {
@@ -238,9 +238,9 @@ namespace ListUpdaterEngine
                             {
                                 #region  Date
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!RuleConditionTable.Columns.Contains(code.d6vDpZ() + b.y.ask()))
                                 {
-                                    XDP31.Columns.Add(new DataColumn
+                                    RuleConditionTable.Columns.Add(new DataColumn
                                                    (code.d6vDpZ() + b.y.ask(),
                                                     typeof(DateTime)));
                                 }
@@ -251,11 +251,11 @@ namespace ListUpdaterEngine
                             {
                                 #region Number
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!RuleConditionTable.Columns.Contains(code.d6vDpZ() + b.y.ask()))
                                 {
                                     // Columns of type asl are stored as double, so kq and FillRuleRow
                                     // keep the fractional part of source values.
-                                    XDP31.Columns.Add(new DataColumn
+                                    RuleConditionTable.Columns.Add(new DataColumn
                                                    (code.d6vDpZ() + b.y.ask(),
                                                     typeof(double)));
                                 }
@@ -266,9 +266,9 @@ namespace ListUpdaterEngine
                             {
                                 #region Decimal
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!RuleConditionTable.Columns.Contains(code.d6vDpZ() + b.y.ask()))
                                 {
-                                    XDP31.Columns.Add(new DataColumn
+                                    RuleConditionTable.Columns.Add(new DataColumn
                                                    (code.d6vDpZ() + b.y.ask(),
                                                     typeof(double)));
                                 }
@@ -279,9 +279,9 @@ namespace ListUpdaterEngine
                             {
                                 #region All
 
-                                if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
+                                if (!RuleConditionTable.Columns.Contains(code.d6vDpZ() + b.y.ask()))
                                 {
-                                    XDP31.Columns.Add(new DataColumn
+                                    RuleConditionTable.Columns.Add(new DataColumn
                                                    (code.d6vDpZ() + b.y.ask(),
                                                     typeof(String)));
                                 }
@@ -429,15 +429,15 @@ namespace ListUpdaterEngine
                         else
                         {
                             // A rule that already has an InternalRule is valid only with operator
-                            // aud, and only when ooBIY has a column named by the rule's value.
+                            // aud, and only when ImportedMetadataTable has a column named by the rule's value.
                             sr_temp = rule.SubRules;
                             if (sr_temp.Operator == b.y.aud())
                             {
                                 columnavail = true;
                                 checkvalues = false;
-                                // If ooBIY is null, checkvalues becomes false and the rule is
+                                // If ImportedMetadataTable is null, checkvalues becomes false and the rule is
                                 // reported as invalid at line 380.
-                                checkvalues = ooBIY != null && ooBIY.Columns.Contains(sr_temp.Value);
+                                checkvalues = ImportedMetadataTable != null && ImportedMetadataTable.Columns.Contains(sr_temp.Value);
                             }
                             else
                             {
@@ -551,7 +551,7 @@ namespace ListUpdaterEngine
                 qyHdm = false;
                 // The row is dropped so that the next fill method creates a new one with NewRow.
                 if (qFzLeZ != null) { qFzLeZ.Delete(); qFzLeZ = null; }
-                if (XDP31 != null) { XDP31.Rows.Clear(); }
+                if (RuleConditionTable != null) { RuleConditionTable.Rows.Clear(); }
                 rowFilter = ga;
             }
             catch (Exception er)
@@ -627,7 +627,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Copies the values by position into the pending row. The source row's layout must match
-        /// the cloned ooBIY columns, which come first in XDP31. Extra source values cause a throw,
+        /// the cloned ImportedMetadataTable columns, which come first in RuleConditionTable. Extra source values cause a throw,
         /// which is logged. Fewer values fill only the leading columns.
         /// </summary>
         private void R18Bs(DataRow sourceRow)
@@ -636,11 +636,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
                         if (sourceRow != null)
                         {
@@ -670,11 +670,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
 
                         // The offset from b3xyB is subtracted in minutes. For example, with an
@@ -741,11 +741,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
 
                         #region
@@ -842,11 +842,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
 
                         // If the live row has no field data, the item is logged and none of the

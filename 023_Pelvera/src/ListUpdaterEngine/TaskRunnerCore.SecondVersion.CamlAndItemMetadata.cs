@@ -470,7 +470,7 @@ namespace ListUpdaterEngine
 			DataRow[] rows = null;
 			try
 			{
-				if (this.ooBIY != null)
+				if (this.ImportedMetadataTable != null)
 				{
 					// Rows[0] throws if the lookup table is empty. The catch logs the error along
 					// with itemKey and returns null.

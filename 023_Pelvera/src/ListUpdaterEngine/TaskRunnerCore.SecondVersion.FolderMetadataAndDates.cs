@@ -31,7 +31,7 @@ namespace ListUpdaterEngine
                 {
                     // With no source table loaded, a missing row is not marked as a problem, so de
                     // keeps its earlier value.
-                    if ((this.ooBIY != null))
+                    if ((this.ImportedMetadataTable != null))
                     {
                         this.de = false;
                         this.ubryP = true;
@@ -49,7 +49,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    if ((this.ooBIY != null))
+                    if ((this.ImportedMetadataTable != null))
                     {
                         this.de = false;
                         this.ubryP = true;
@@ -165,7 +165,7 @@ namespace ListUpdaterEngine
                                 {
                                     // A missing status column gives an error message naming that
                                     // column instead of throwing on the row indexer.
-                                    if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
+                                    if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
                                     {
                                         this.approvalStatusError = this.it(matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
                                     }
@@ -198,7 +198,7 @@ namespace ListUpdaterEngine
                                     // set by the status switch above.
                                     if ((((matchingRows != null) 
                                                     && ((matchingRows.Length != 0) 
-                                                    && this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusComment)))))
+                                                    && this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusComment)))))
                                     {
                                         this.ep = matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusComment].ToString();
                                     }
@@ -503,7 +503,7 @@ namespace ListUpdaterEngine
             // Which prefix is used depends on whether the item is still imported.
             if (((this.ubryP == true) 
                         && ((this.de == false) 
-                        && (this.ooBIY != null)))) {
+                        && (this.ImportedMetadataTable != null)))) {
                 if (((this.db == false) 
                             || ((this.dd == true) 
                             || (this.dc == true)))) {
@@ -670,7 +670,7 @@ namespace ListUpdaterEngine
                             this.qPBhn = System.DateTime.MinValue;
                             if ((null != this.en))
                             {
-                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderCreatedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderCreatedDate))
                                 {
                                     createdValue = this.en[this.gl.Metadata.FolderCreatedDate].ToString();
                                 }
@@ -842,7 +842,7 @@ namespace ListUpdaterEngine
                             this.dp = System.DateTime.Now;
                             if ((null != this.en))
                             {
-                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderModifiedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderModifiedDate))
                                 {
                                     modifiedValue = this.en[this.gl.Metadata.FolderModifiedDate].ToString();
                                 }

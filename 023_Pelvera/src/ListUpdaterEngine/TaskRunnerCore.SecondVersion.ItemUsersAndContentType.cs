@@ -55,7 +55,7 @@ namespace ListUpdaterEngine
                             {
                                 // When the column is missing, an error is recorded and the lookup
                                 // below is skipped.
-                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FileCreatedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FileCreatedBy))
                                 {
                                     this.eKgRG = this.en[this.gl.Metadata.FileCreatedBy].ToString();
                                 }
@@ -253,7 +253,7 @@ namespace ListUpdaterEngine
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.LookupFile:
                             if (this.en != null)
                             {
-                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FileModifiedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FileModifiedBy))
                                 {
                                     this.dx = this.en[this.gl.Metadata.FileModifiedBy].ToString();
                                 }
@@ -450,7 +450,7 @@ namespace ListUpdaterEngine
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
                             if (this.en != null)
                             {
-                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentType))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentType))
                                 {
                                     this.ek = this.en[this.gl.Metadata.FolderContentType].ToString();
                                     this.rZnm3Z(this.ek, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.LookupFile);
@@ -783,7 +783,7 @@ namespace ListUpdaterEngine
             DataRow[] result = null;
             try
             {
-                if (this.ooBIY != null)
+                if (this.ImportedMetadataTable != null)
                 {
                     if (this.gl.IsBatchFileUsedAsLookupFile)
                     {
@@ -795,7 +795,7 @@ namespace ListUpdaterEngine
                     {
                         // The key is quoted and inserted into a DataTable.Select filter
                         // expression.
-                        result = this.ooBIY.Select(string.Format(a.y.alt(), Pelvera.Windows.Application.Text.StringFormat.Quotes(key)));
+                        result = this.ImportedMetadataTable.Select(string.Format(a.y.alt(), Pelvera.Windows.Application.Text.StringFormat.Quotes(key)));
                     }
                 }
                 else if (this.ZLQ3L == a.y.ώ() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0)

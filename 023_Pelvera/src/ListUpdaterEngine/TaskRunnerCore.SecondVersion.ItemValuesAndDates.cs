@@ -390,7 +390,7 @@ namespace ListUpdaterEngine
                             YU5yFZ = DateTime.Now;
                             if (en != null)
                             {
-                                if (ooBIY.Columns.Contains(gl.Metadata.FileCreatedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gl.Metadata.FileCreatedDate))
                                 {
                                     createdText = en[gl.Metadata.FileCreatedDate].ToString();
                                 }
@@ -573,7 +573,7 @@ namespace ListUpdaterEngine
                             dl = DateTime.Now;
                             if (en != null)
                             {
-                                if (ooBIY.Columns.Contains(gl.Metadata.FileModifiedDate))
+                                if (ImportedMetadataTable.Columns.Contains(gl.Metadata.FileModifiedDate))
                                 {
                                     modifiedText = en[gl.Metadata.FileModifiedDate].ToString();
                                 }

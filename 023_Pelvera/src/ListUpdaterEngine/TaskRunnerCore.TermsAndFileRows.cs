@@ -716,7 +716,7 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				if (ooBIY != null)
+				if (ImportedMetadataTable != null)
 				{
 					if (gn.IsBatchFileUsedAsLookupFile)
 					{
@@ -882,7 +882,7 @@ namespace ListUpdaterEngine
 							// as they were.
 							if (rows != null && rows.Length != 0)
 							{
-								if ((ooBIY ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
+								if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
 								{
 									approvalStatusError = mv(rows[0][gn.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 								}
@@ -916,7 +916,7 @@ namespace ListUpdaterEngine
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.ColumnName:
 								if (rows != null && rows.Length != 0)
 								{
-									if ((ooBIY ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusComment))
+									if ((ImportedMetadataTable ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusComment))
 									{
 										iv = rows[0][gn.Metadata.FileContentApprovalStatusComment].ToString();
 									}

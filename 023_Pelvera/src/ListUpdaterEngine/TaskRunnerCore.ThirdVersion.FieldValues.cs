@@ -52,7 +52,7 @@ namespace ListUpdaterEngine
                             // With MappingOption 0 and a row column of the same name, the raw cell
                             // is used as it is and is not trimmed. Every other case goes through
                             // the column mappings.
-                            if (this.ooBIY.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -66,7 +66,7 @@ namespace ListUpdaterEngine
                                     if (string.Equals(columnMapping.type, u.abp(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         mapping = columnMapping;
-                                        if (this.ooBIY.Columns.Contains(columnMapping.Source))
+                                        if (this.ImportedMetadataTable.Columns.Contains(columnMapping.Source))
                                         {
                                             value = row[columnMapping.Source].ToString().Trim();
                                             break;
@@ -81,7 +81,7 @@ namespace ListUpdaterEngine
                                 // An empty mapped value falls back to the row's own column of the
                                 // same name, if there is one. A cell that is trimmed to empty also
                                 // falls back here.
-                                if (string.IsNullOrEmpty(value) && this.ooBIY.Columns.Contains(column.ColumnName))
+                                if (string.IsNullOrEmpty(value) && this.ImportedMetadataTable.Columns.Contains(column.ColumnName))
                                 {
                                     value = row[column.ColumnName.Trim()].ToString();
                                 }
@@ -720,7 +720,7 @@ namespace ListUpdaterEngine
 
                         if (ZLQ3L == u.ua())
                         {
-                            if (this.ooBIY.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -731,7 +731,7 @@ namespace ListUpdaterEngine
                                     if (string.Equals(columnMapping.type, u.abp(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         mapping = columnMapping;
-                                        if (this.ooBIY.Columns.Contains(columnMapping.Source))
+                                        if (this.ImportedMetadataTable.Columns.Contains(columnMapping.Source))
                                         {
                                             value = row[columnMapping.Source].ToString().Trim();
                                             break;
@@ -743,7 +743,7 @@ namespace ListUpdaterEngine
                                         }
                                     }
                                 }
-                                if (string.IsNullOrEmpty(value) && this.ooBIY.Columns.Contains(column.ColumnName))
+                                if (string.IsNullOrEmpty(value) && this.ImportedMetadataTable.Columns.Contains(column.ColumnName))
                                 {
                                     value = row[column.ColumnName.Trim()].ToString();
                                 }

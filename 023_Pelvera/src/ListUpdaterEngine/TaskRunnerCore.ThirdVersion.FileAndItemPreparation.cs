@@ -658,7 +658,7 @@ namespace ListUpdaterEngine
 
             // Adds a prefix to the warnings when no source row matched but a source table exists.
             // The prefix differs depending on whether the item will be skipped.
-            if (ubryP && !eb && ooBIY != null)
+            if (ubryP && !eb && ImportedMetadataTable != null)
             {
                 if (!dy || ea || dz)
                 {
@@ -848,7 +848,7 @@ namespace ListUpdaterEngine
                 }
             }
 
-            if (ubryP && !eb && ooBIY != null)
+            if (ubryP && !eb && ImportedMetadataTable != null)
             {
                 if (!dy || ea || dz)
                 {

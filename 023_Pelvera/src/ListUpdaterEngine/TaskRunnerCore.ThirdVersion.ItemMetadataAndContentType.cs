@@ -10,7 +10,7 @@ namespace ListUpdaterEngine {
     {
         
         /// <summary>
-        /// Chooses the check-in comment into ev. FromMetadataColumn leaves ev unchanged when ooBIY
+        /// Chooses the check-in comment into ev. FromMetadataColumn leaves ev unchanged when ImportedMetadataTable
         /// lacks the named column. Errors are only logged, so ev may keep the previous item's
         /// comment.
         /// </summary>
@@ -27,7 +27,7 @@ namespace ListUpdaterEngine {
                         this.ev = this.fl.FileOptions.CheckInComments;
                         break;
                     case Pelvera.DocKIT.Controls.CheckInCommentOptions.FromMetadataColumn:
-                        if (this.ooBIY.Columns.Contains(this.fl.FileOptions.CheckInComments))
+                        if (this.ImportedMetadataTable.Columns.Contains(this.fl.FileOptions.CheckInComments))
                         {
                             this.ev = this.fe[this.fl.FileOptions.CheckInComments].ToString();
                         }
@@ -428,7 +428,7 @@ namespace ListUpdaterEngine {
                         value = string.Empty;
                         if ((this.ZLQ3L == u.ua()))
                         {
-                            if (((this.ooBIY.Columns.Contains(column.ColumnName) == true) 
+                            if (((this.ImportedMetadataTable.Columns.Contains(column.ColumnName) == true) 
                                         && (this.fl.Lookup.MappingOption == 0)))
                             {
                                 // The row's column names use '#' where field names have '.'. For
@@ -439,14 +439,14 @@ namespace ListUpdaterEngine {
                             {
                                 // In ua mode with mapping on, the first mapping of type abp whose
                                 // destination matches the column is used. The source value is read
-                                // only when ooBIY has the column; otherwise the value stays empty.
+                                // only when ImportedMetadataTable has the column; otherwise the value stays empty.
                                 foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in this.dv.ColumnMapping.Columns)
                                 {
                                     if ((string.Equals(columnMapping.type, u.abp(), System.StringComparison.InvariantCultureIgnoreCase) 
                                                 && (string.Equals(columnMapping.Destination, column.ColumnName, System.StringComparison.InvariantCultureIgnoreCase) == true)))
                                     {
                                         mapping = columnMapping;
-                                        if ((this.ooBIY.Columns.Contains(column.ColumnName) == true))
+                                        if ((this.ImportedMetadataTable.Columns.Contains(column.ColumnName) == true))
                                         {
                                             value = row[columnMapping.Source].ToString().Trim();
                                             break;
@@ -456,9 +456,9 @@ namespace ListUpdaterEngine {
                                     }
                                 }
                                 // An empty mapped value falls back to the row column of the same
-                                // trimmed name, if ooBIY has it.
+                                // trimmed name, if ImportedMetadataTable has it.
                                 if (((string.IsNullOrEmpty(value) == true) 
-                                            && (this.ooBIY.Columns.Contains(column.ColumnName) == true)))
+                                            && (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) == true)))
                                 {
                                     value = row[column.ColumnName.Trim()].ToString();
                                 }

@@ -459,7 +459,7 @@ namespace ListUpdaterEngine
                                 // When the configured column is missing, the current time is used
                                 // as the text to parse, and an error is still recorded. That error
                                 // can start the alternate-date fallback below.
-                                if(ooBIY.Columns.Contains(fl.Metadata.FileCreatedDate))
+                                if(ImportedMetadataTable.Columns.Contains(fl.Metadata.FileCreatedDate))
                                 {
                                     createdDateValue = fe[fl.Metadata.FileCreatedDate].ToString();
                                 }
@@ -583,7 +583,7 @@ namespace ListUpdaterEngine
                             ei = DateTime.MinValue;
                             if(fe != null)
                             {
-                                if(ooBIY.Columns.Contains(fl.Metadata.FileModifiedDate))
+                                if(ImportedMetadataTable.Columns.Contains(fl.Metadata.FileModifiedDate))
                                 {
                                     modifiedDateValue = fe[fl.Metadata.FileModifiedDate].ToString();
                                 }

@@ -29,14 +29,14 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         // One row is created and reused for every item. Each mapped field
                         // overwrites its own column, so a column that no field writes keeps the
                         // value from the previous item.
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
 
                         // When the item has no values, the row is left as it was and the item name
@@ -155,16 +155,16 @@ namespace ListUpdaterEngine
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
 
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
                     // The table always holds at most this one row. Select therefore returns one
                     // row exactly when the current item meets the expression.
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         // The row is marked unchanged after it is added to the table.
                         qFzLeZ.AcceptChanges();
                     }
@@ -177,7 +177,7 @@ namespace ListUpdaterEngine
                             if (gg != string.Empty)
                             {
 
-                                DataRow[] drs = XDP31.Select(gg);
+                                DataRow[] drs = RuleConditionTable.Select(gg);
 
                                 if (drs != null && drs.Length == 1)
                                 {
@@ -194,7 +194,7 @@ namespace ListUpdaterEngine
                         {
                             if (NcQwL != string.Empty)
                             {
-                                DataRow[] drs = XDP31.Select(NcQwL);
+                                DataRow[] drs = RuleConditionTable.Select(NcQwL);
 
                                 if (drs != null && drs.Length == 1)
                                 {
@@ -218,11 +218,11 @@ namespace ListUpdaterEngine
                             // The guard above still checks only gg.
                             if (qyHdm)
                             {
-                                drs = XDP31.Select(rowFilter);
+                                drs = RuleConditionTable.Select(rowFilter);
                             }
                             else
                             {
-                                drs = XDP31.Select(gg);
+                                drs = RuleConditionTable.Select(gg);
                             }
 
                             if (drs != null && drs.Length == 1)
@@ -257,14 +257,14 @@ namespace ListUpdaterEngine
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
 
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         qFzLeZ.AcceptChanges();
                     }
                     // The delete rule is evaluated only in this mode. In any other mode the method
@@ -273,7 +273,7 @@ namespace ListUpdaterEngine
                     {
                         if (NcQwL != string.Empty)
                         {
-                            DataRow[] drs = XDP31.Select(NcQwL);
+                            DataRow[] drs = RuleConditionTable.Select(NcQwL);
 
                             if (drs != null && drs.Length == 1)
                             {

@@ -26,33 +26,33 @@ namespace ListUpdaterEngine
                 if (this.ge || this.ZISES)
                 {
                     // Without an imported table, only the fixed and custom columns are used.
-                    this.XDP31 = new DataTable();
+                    this.RuleConditionTable = new DataTable();
 
-                    if (this.ooBIY != null)
+                    if (this.ImportedMetadataTable != null)
                     {
                         // Clone copies only the schema, never the rows. Every imported column gets
                         // the suffix so its name cannot clash with the fixed file-property columns
                         // added below or with the custom field columns. The rename must run before
                         // those columns are added, because the loop only covers the cloned ones.
-                        this.XDP31 = this.ooBIY.Clone();
-                        foreach (DataColumn column in this.XDP31.Columns)
+                        this.RuleConditionTable = this.ImportedMetadataTable.Clone();
+                        foreach (DataColumn column in this.RuleConditionTable.Columns)
                             column.ColumnName += u.aaj();
                     }
 
-                    this.XDP31.Columns.Add(new DataColumn(u.ya(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yc(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yb(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.ye(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yf(), typeof(double)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yg(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yh(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yi(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yj(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.ym(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yk(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yl(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yn(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yo(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.ya(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yc(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yb(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.ye(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yf(), typeof(double)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yg(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yh(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yi(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yj(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.ym(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yk(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yl(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yn(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yo(), typeof(string)));
 
                     try
                     {
@@ -197,22 +197,22 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if (this.XDP31 != null)
+                if (this.RuleConditionTable != null)
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (field.q4CKF() && field.d6vDpZ() != u.xn() && !this.XDP31.Columns.Contains(field.d6vDpZ() + u.xp()))
+                        if (field.q4CKF() && field.d6vDpZ() != u.xn() && !this.RuleConditionTable.Columns.Contains(field.d6vDpZ() + u.xp()))
                         {
                             // The column type follows the field type: DateTime, Number (double),
                             // Currency (double), and string for all other types.
                             if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(DateTime)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(DateTime)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
                             else
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(string)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(string)));
                         }
                     }
                 }
@@ -324,7 +324,7 @@ namespace ListUpdaterEngine
                                 flag = false;
                                 // A reference rule is valid only when its value names a column of
                                 // the imported table. With no imported table it always fails.
-                                flag = this.ooBIY != null && this.ooBIY.Columns.Contains(subRule.Value);
+                                flag = this.ImportedMetadataTable != null && this.ImportedMetadataTable.Columns.Contains(subRule.Value);
                             }
                             else
                             {
@@ -492,9 +492,9 @@ namespace ListUpdaterEngine
                     this.qFzLeZ.Delete();
                     this.qFzLeZ = null;
                 }
-                if (this.XDP31 != null)
+                if (this.RuleConditionTable != null)
                 {
-                    this.XDP31.Rows.Clear();
+                    this.RuleConditionTable.Rows.Clear();
                 }
                 // Date placeholders are replaced in rowFilter. Resetting it to gg keeps the values of
                 // one item out of the next.
@@ -575,16 +575,16 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
 
                         if (dr != null)
                         {
                             object[] itemArray = dr.ItemArray;
-                            // ItemArray is assigned by position. This lines up only because XDP31
-                            // was cloned from ooBIY, so the imported columns come first and in the
+                            // ItemArray is assigned by position. This lines up only because RuleConditionTable
+                            // was cloned from ImportedMetadataTable, so the imported columns come first and in the
                             // same order. The file-property and custom columns after them are left
                             // as they were.
                             this.qFzLeZ.ItemArray = itemArray;
@@ -607,11 +607,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
                         {
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
                         // Both dates are moved back by the offset in minutes from fq.b3xyB(). For
@@ -678,11 +678,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
                         {
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
@@ -761,11 +761,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
                         {
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())

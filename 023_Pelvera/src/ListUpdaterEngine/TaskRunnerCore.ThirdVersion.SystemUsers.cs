@@ -49,7 +49,7 @@ namespace ListUpdaterEngine {
                             // When fe is null, nothing runs here. There is no lookup and no error,
                             // and eKgRG keeps whatever value it already held.
                             if ((this.fe != null)) {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
                                     this.eKgRG = this.fe[this.fl.Metadata.FileCreatedBy].ToString();
                                 }
                                 else {
@@ -193,7 +193,7 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
                                     this.et = this.fe[this.fl.Metadata.FileModifiedBy].ToString();
                                 }
                                 else {
@@ -348,7 +348,7 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileCreatedBy)) {
                                     this.eKgRG = this.fe[this.fl.Metadata.FileCreatedBy].ToString();
                                 }
                                 else {
@@ -518,7 +518,7 @@ namespace ListUpdaterEngine {
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.FromMetadataColumn:
                             if ((this.fe != null)) {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileModifiedBy)) {
                                     this.et = this.fe[this.fl.Metadata.FileModifiedBy].ToString();
                                 }
                                 else {

@@ -590,11 +590,11 @@ namespace ListUpdaterEngine {
         private System.Data.DataRow[] ik(string key) {
             System.Data.DataRow[] rows = null;
             try {
-                if (ooBIY != null) {
+                if (ImportedMetadataTable != null) {
                     if (fl.IsBatchFileUsedAsLookupFile) {
                         // The first table wins when present. If its flag is off, the second table
                         // is not tried and null is returned.
-                        rows = new System.Data.DataRow[] { ooBIY.Rows[0] };
+                        rows = new System.Data.DataRow[] { ImportedMetadataTable.Rows[0] };
                     }
                 } else if (ZLQ3L == u.º() && rNk5c != null && rNk5c.Rows.Count > 0) {
                     rows = new System.Data.DataRow[] { rNk5c.Rows[0] };

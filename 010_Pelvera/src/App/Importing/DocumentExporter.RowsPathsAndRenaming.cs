@@ -76,7 +76,7 @@ if (method != null)
 				{
 				if (method == ImportMessages.м() || method == ImportMessages.ң())
 					{
-					if (ooBIY != null)
+					if (ImportedMetadataTable != null)
 					{
 				rows=SelectRowsForPath(path);
 						// An empty array means no row matched, so the next candidate is tried. A
@@ -116,7 +116,7 @@ if (method != null)
 					// candidate paths.
 					if (cr == false)
 					{
-				if (ooBIY != null)
+				if (ImportedMetadataTable != null)
 					{
 					rows=SelectRowsForPath(path);
 						if ( rows != null && rows.Length == 0)
@@ -401,22 +401,22 @@ Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Imp
 		DataRow[] rows=null;
 		try
 		{
-			if(ooBIY!=null)
+			if(ImportedMetadataTable!=null)
 			{
-				rows=ooBIY.Select(string.Format(ImportMessages.bdl(),StringFormat.Quotes(path)));
+				rows=ImportedMetadataTable.Select(string.Format(ImportMessages.bdl(),StringFormat.Quotes(path)));
 				if(rows!=null && rows.Length==0)
 				{
 					string mappedPath= ResolveMappedPath(path);
 					if(!string.IsNullOrEmpty(mappedPath))
 					{
-						rows=ooBIY.Select(string.Format(ImportMessages.bdl(),StringFormat.Quotes(mappedPath)));
+						rows=ImportedMetadataTable.Select(string.Format(ImportMessages.bdl(),StringFormat.Quotes(mappedPath)));
 					}
 					if(rows!=null && rows.Length==0)
 					{
 				string[] alternatePaths= GetAlternateDrivePaths(path);
 				foreach(string alternatePath in alternatePaths)
 						{
-					rows=ooBIY.Select(string.Format(ImportMessages.bdl(),StringFormat.Quotes(alternatePath)));
+					rows=ImportedMetadataTable.Select(string.Format(ImportMessages.bdl(),StringFormat.Quotes(alternatePath)));
 						if(rows!=null && rows.Length>0)
 						{
 							break;

@@ -886,7 +886,7 @@ namespace App.Importing
 				{
 					if (importMethod == Export.Data.ImportMessages.м() || importMethod == Export.Data.ImportMessages.ң())
 					{
-						if (ooBIY != null)
+						if (ImportedMetadataTable != null)
 						{
 							itemsDRow = SelectRowsForPath(curPath);
 							// The lookup tries the current path first, then the list path with
@@ -966,7 +966,7 @@ namespace App.Importing
 								}
 							}
 						}
-						else if (ooBIY != null)
+						else if (ImportedMetadataTable != null)
 						{
 							itemsDRow = SelectRowsForPath(curPath);
 							if (itemsDRow != null && itemsDRow.Length == 0)

@@ -468,48 +468,48 @@ namespace Pelvera.SPListX.Exporting
                     // The fixed columns are added before any field columns, so their order and
                     // types come first in every log row. Per-field columns are appended later by
                     // AddFieldColumns.
-                    XDP31 = new DataTable();
-                    XDP31.Columns.Add(new DataColumn(b.ar.А(),
+                    RuleConditionTable = new DataTable();
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.А(),
                                                    typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Б(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Б(),
                                                    typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.В(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.В(),
                                                    typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Г(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Г(),
                                                    typeof(DateTime)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Д(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Д(),
                                                    typeof(double)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Е(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Е(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Ж(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Ж(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Й(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Й(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.М(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.М(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.К(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.К(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Л(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Л(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Р(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Р(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.П(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.П(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.С(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.С(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.О(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.О(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Н(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Н(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.З(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.З(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.И(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.И(),
                                                    typeof(double)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.У(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.У(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Ф(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Ф(),
                                                    typeof(string)));
-                    XDP31.Columns.Add(new DataColumn(b.ar.Т(),
+                    RuleConditionTable.Columns.Add(new DataColumn(b.ar.Т(),
                                                    typeof(string)));
 
                     // The three levels run in order in one try block. If an earlier level throws,
@@ -995,7 +995,7 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
                     foreach (FieldNameCollection fieldEntry in
                         fz.FieldNameCollection)
@@ -1014,32 +1014,32 @@ namespace Pelvera.SPListX.Exporting
                                               StringComparison.
                                                   InvariantCultureIgnoreCase)
                                 && field.d6vDpZ() != b.ar.Ѓ() &&
-                                !XDP31.Columns.Contains(field.d6vDpZ()))
+                                !RuleConditionTable.Columns.Contains(field.d6vDpZ()))
                             {
                                 // Fields of type Έ get DateTime columns, types Ή and Є get double
                                 // columns, and every other type is stored as string.
                                 if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Έ())
                                 {
-                                    XDP31.Columns.Add(new DataColumn(field.
+                                    RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  d6vDpZ(),
                                                              typeof(DateTime)))
                                         ;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Ή())
                                 {
-                                    XDP31.Columns.Add(new DataColumn(field.
+                                    RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  d6vDpZ(),
                                                              typeof(double)));
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Є())
                                 {
-                                    XDP31.Columns.Add(new DataColumn(field.
+                                    RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  d6vDpZ(),
                                                              typeof(double)));
                                 }
                                 else
                                 {
-                                    XDP31.Columns.Add(new DataColumn(field.
+                                    RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  d6vDpZ(),
                                                              typeof(string)));
                                 }

@@ -501,7 +501,7 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Releases the previous query object and clears the cached rows before a new export.
-        /// Without this, rows from an earlier run would stay in XDP31.
+        /// Without this, rows from an earlier run would stay in RuleConditionTable.
         /// </summary>
         private void PrepareFilter()
         {
@@ -510,9 +510,9 @@ namespace Pelvera.SPListX.Exporting
                 this.qFzLeZ.Delete();
                 this.qFzLeZ = null;
             }
-            if (this.XDP31 != null)
+            if (this.RuleConditionTable != null)
             {
-                this.XDP31.Rows.Clear();
+                this.RuleConditionTable.Rows.Clear();
             }
         }
 
@@ -530,9 +530,9 @@ namespace Pelvera.SPListX.Exporting
                     this.qFzLeZ.Delete();
                     this.qFzLeZ = null;
                 }
-                if (this.XDP31 != null)
+                if (this.RuleConditionTable != null)
                 {
-                    this.XDP31.Rows.Clear();
+                    this.RuleConditionTable.Rows.Clear();
                 }
                 // Works on a copy, so hw keeps its placeholders for the next run.
                 this.hz = this.hw.ToString();
@@ -649,9 +649,9 @@ namespace Pelvera.SPListX.Exporting
                     this.qFzLeZ.Delete();
                     this.qFzLeZ = null;
                 }
-                if (this.XDP31 != null)
+                if (this.RuleConditionTable != null)
                 {
-                    this.XDP31.Rows.Clear();
+                    this.RuleConditionTable.Rows.Clear();
                 }
                 this.hz = this.hw.ToString();
                 if (this.hz.Contains(b.ar.Ц()))
@@ -752,9 +752,9 @@ namespace Pelvera.SPListX.Exporting
                     this.qFzLeZ.Delete();
                     this.qFzLeZ = null;
                 }
-                if (this.XDP31 != null)
+                if (this.RuleConditionTable != null)
                 {
-                    this.XDP31.Rows.Clear();
+                    this.RuleConditionTable.Rows.Clear();
                 }
                 this.ia = this.hv.ToString();
                 if (this.ia.Contains(b.ar.Ц()))

@@ -23,7 +23,7 @@ namespace Pelvera.SPListX.Exporting
     {
         /// <summary>
         /// Writes the built-in properties into the pending row, creating the row if needed. It does
-        /// nothing unless hd is set and XDP31 exists.
+        /// nothing unless hd is set and RuleConditionTable exists.
         /// </summary>
         private void nr(System.DateTime created, System.DateTime modified, double size, string name, string author, string extension, string baseName, string editor, string modifiedBy, string createdBy, string baseType, string template, bool isFolder, string siteUrl, double level, string listTitle, string listUrl, string contentType, string versionLabel, string itemId)
         {
@@ -33,11 +33,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
                         // The Date columns hold the local calendar day as short-date text. The
                         // columns next to them keep the full timestamp as it was passed in.
@@ -99,11 +99,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
@@ -250,11 +250,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
@@ -377,11 +377,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
 
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
@@ -499,22 +499,22 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         private MetadataRuleValidationResult nt(out string error, string filter, string alternateFilter)
         {
-            // If XDP31 is null, nothing is evaluated and the result stays ErrorOccurred with an
+            // If RuleConditionTable is null, nothing is evaluated and the result stays ErrorOccurred with an
             // empty error text.
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             error = "";
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
                     // Earlier rows are cleared first, so the filter only ever sees the object
                     // being checked now.
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        // The row was built with XDP31.NewRow() and is not yet part of the table.
+                        // The row was built with RuleConditionTable.NewRow() and is not yet part of the table.
                         // It has to be added here before Select can see it.
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         qFzLeZ.AcceptChanges();
                     }
                     // An empty filter counts as satisfied. Note that a null filter is not equal to
@@ -526,11 +526,11 @@ namespace Pelvera.SPListX.Exporting
                         // pass the rule's matching alternate (hj, hk) or null.
                         if (qyHdm)
                         {
-                            rows = XDP31.Select(alternateFilter);
+                            rows = RuleConditionTable.Select(alternateFilter);
                         }
                         else
                         {
-                            rows = XDP31.Select(filter);
+                            rows = RuleConditionTable.Select(filter);
                         }
                         // The table holds at most the one pending row, so exactly one match means
                         // this object meets the rule. Zero matches, or no row at all, means it

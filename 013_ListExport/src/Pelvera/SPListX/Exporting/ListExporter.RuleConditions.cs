@@ -549,7 +549,7 @@ namespace Pelvera.SPListX.Exporting
         }
         
         /// <summary>
-        /// Deletes the previous qFzLeZ and empties XDP31 without rebuilding the query text.
+        /// Deletes the previous qFzLeZ and empties RuleConditionTable without rebuilding the query text.
         /// </summary>
         void pXiaR()
         {
@@ -558,15 +558,15 @@ namespace Pelvera.SPListX.Exporting
                 qFzLeZ.Delete();
                 qFzLeZ = null;
             }
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
-                XDP31.Rows.Clear();
+                RuleConditionTable.Rows.Clear();
             }
         }
 
         /// <summary>
         /// Copies hg into hj and replaces each date placeholder with a condition based on source's
-        /// previous export. qFzLeZ and XDP31 are cleared first so no earlier result is mixed with
+        /// previous export. qFzLeZ and RuleConditionTable are cleared first so no earlier result is mixed with
         /// the new one. qyHdm is set when any placeholder was present.
         /// </summary>
         private void pXiaR(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a source)
@@ -581,9 +581,9 @@ namespace Pelvera.SPListX.Exporting
                     qFzLeZ.Delete();
                     qFzLeZ = null;
                 }
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                 }               
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfv()))
@@ -715,9 +715,9 @@ namespace Pelvera.SPListX.Exporting
                     qFzLeZ.Delete();
                     qFzLeZ = null;
                 }
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                 }
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfm()))
@@ -831,9 +831,9 @@ namespace Pelvera.SPListX.Exporting
                     qFzLeZ.Delete();
                     qFzLeZ = null;
                 }
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                 }
                 hk = hf.ToString();
                 if (hk.Contains(bg.bfm()))

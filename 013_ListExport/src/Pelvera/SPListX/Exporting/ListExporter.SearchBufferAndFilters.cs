@@ -235,7 +235,7 @@ namespace Pelvera.SPListX.Exporting
             hw = string.Empty;
             clImz = string.Empty;
             ib = b.ar.aab();
-            ooBIY = new DataTable();
+            ImportedMetadataTable = new DataTable();
             umLokZ = true;
             // The REST search service is the default; in search mode, items are queried only when
             // sEMdWZ is something other than REST. A REST setting is reported with status -900

@@ -315,7 +315,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 this.ez = true;
                 this.gi = rows[0];
             }
-            else if (ooBIY != null)
+            else if (ImportedMetadataTable != null)
             {
                 this.ez = false;
                 if (this.fe || this.dr.Lookup.DoesMetadataContainForDocumentVersions)
