@@ -55,7 +55,7 @@ namespace ListExporter.Tests
             Directory.CreateDirectory(output);
             ListExport.ListExporter exporter = CreateExporter(settings, library);
             Set(exporter, "ZLQ3L", ListExport.StringTable.ReadStringAt2820Len8());
-            Set(exporter, "KSsPu", library.Root.AbsoluteUrl + "/readme.txt");
+            Set(exporter, "ObjectUrl", library.Root.AbsoluteUrl + "/readme.txt");
             Set(exporter, "hh", output);
             exporter.PrepareOutputFolders();
             Set(exporter, "isReady", true);

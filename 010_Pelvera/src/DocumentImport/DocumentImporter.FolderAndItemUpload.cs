@@ -66,7 +66,7 @@ namespace DocumentImport {
                 {
                     if (ImportedMetadataTable != null)
                     {
-                        EAyJs = FindMetadataRows(KSsPu);
+                        EAyJs = FindMetadataRows(ObjectUrl);
                     }
                 }
                 else if (batchMode == Resources.ResourceStrings.azn())
@@ -81,7 +81,7 @@ namespace DocumentImport {
                         }
                         else
                         {
-                            EAyJs = FindMetadataRows(KSsPu);
+                            EAyJs = FindMetadataRows(ObjectUrl);
                         }
                     }
                 }
@@ -122,7 +122,7 @@ namespace DocumentImport {
                     case Pelvera.DocKIT.Controls.NameOptions.Formula:
                         // A failed formula leaves its message in formulaError, which is not read
                         // again in this method, so the name may come back empty.
-                        mappedName = ProcessTable(Resources.ResourceStrings.com(), metadataRow, KSsPu, false, out formulaError);
+                        mappedName = ProcessTable(Resources.ResourceStrings.com(), metadataRow, ObjectUrl, false, out formulaError);
                         break;
                     case Pelvera.DocKIT.Controls.NameOptions.OriginalName:
                         mappedName = itemName;
@@ -196,7 +196,7 @@ namespace DocumentImport {
                                 fb = Resources.ResourceStrings.bxi();
                             }
                             // The record is saved whether the remote call succeeded or not.
-                            SaveRecord(folderItem.DisplayUrl, KSsPu, fc, ei);
+                            SaveRecord(folderItem.DisplayUrl, ObjectUrl, fc, ei);
                         }
                         else
                         {
@@ -248,7 +248,7 @@ namespace DocumentImport {
                             // cCiCT is set when the folder was either updated or locked, and is
                             // used outside this method.
                             cCiCT = (isUpdated || isLocked);
-                            SaveRecord(folderItem.DisplayUrl, KSsPu, fc, ei);
+                            SaveRecord(folderItem.DisplayUrl, ObjectUrl, fc, ei);
                         }
                     }
                     else
@@ -470,7 +470,7 @@ namespace DocumentImport {
             }
             // The root path keeps the full share. Each child gets an even part, for example 0.5
             // split over 4 entries gives 0.125 each.
-            if (sourcePath != KSsPu)
+            if (sourcePath != ObjectUrl)
             {
                 long itemCount = 0L;
                 itemCount += ((files != null) ? global::System.Linq.Enumerable.LongCount<string>(files) : 0L);

@@ -179,7 +179,7 @@ namespace ListExport
         private DateTime dx;
         private int dynamiccounttotal;
         private string dz;
-        private string E1WXf;
+        private string LoggedObjectPath;
         private string ea;
         private string ec;
         private bool ed;
@@ -261,7 +261,7 @@ namespace ListExport
         private bool itemUniqueRoleAssignment;
         private string itemUrl;
         private int j1TU1Z;
-        private string KSsPu;
+        private string ObjectUrl;
         private string lastappendcolumn;
         private DateTime lastExportDate;
         private DateTime lastProcessed;

@@ -82,7 +82,7 @@ namespace ListExport
                     {
 
                         dq = d.__n35486bd99d56c30be7b46863();
-                        E1WXf = d.__n35486bd99d56c30be7b46863();
+                        LoggedObjectPath = d.__n35486bd99d56c30be7b46863();
                         dr = strrootfolder;
                         ec = d.BYp5WZ(); ;
                         ResultNumber = 1;
@@ -113,7 +113,7 @@ namespace ListExport
                         blnSuccessfulExport = false;
                         jt();
 
-                        SaveItem(E1WXf, dr, 0, 0, 0, 0);
+                        SaveItem(LoggedObjectPath, dr, 0, 0, 0, 0);
 
                     }
                 }
@@ -279,9 +279,9 @@ namespace ListExport
                                 hv = "";
                                 AddExportColumns();
                                 InitializeExport(currentList, ref ColumnSet, true);
-                                KSsPu = currentList.__na125081a0ea7a5c88b26f709();
+                                ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
                                 strListname = currentList.__na125081a0ea7a5c88b26f709();
-                                E1WXf = currentList.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = currentList.__na125081a0ea7a5c88b26f709();
                                 iRmysZ = currentList.__nec6e1c77fb34b500939e1aa0();
                                 App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = currentList.b3xyB();
                                 App.ExportFilters.CamlRuleBuilder.VersionMode = currentList.__n44743630dc4ac83e8f128480();
@@ -315,7 +315,7 @@ namespace ListExport
                                 du = StringTable.ReadText033();
                                 eg = StringTable.ReadText035();
                                 jt();
-                                AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                                 SaveSummaryRow();
                                 du = StringTable.ReadText236();
 
@@ -341,7 +341,7 @@ namespace ListExport
 
 
         /// <summary>
-        /// Exports the single object that KSsPu resolves to: a web, folder, list item or document,
+        /// Exports the single object that ObjectUrl resolves to: a web, folder, list item or document,
         /// and then writes the summary. It returns Break only when the evaluation limit is reached
         /// or the export is cancelled.
         /// </summary>
@@ -379,7 +379,7 @@ namespace ListExport
                     // objType is passed by reference with Empty as its start value, and the
                     // returned object is cast below according to the type that comes back, so the
                     // cast and the type must always match.
-                    objSearchResults = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objType);
+                    objSearchResults = currentList.KsvQaZ().__n86160922911807d518cf89cb(ObjectUrl, ref objType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
@@ -387,7 +387,7 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
                         oSite = (__n9571a7e38acef1757c493517.ExportContext)objSearchResults;
-                        KSsPu = oSite.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
                         ds = StringTable.ReadStringAt786Len8();
                         ed = true;
                         XewKZ = 0;
@@ -396,8 +396,8 @@ namespace ListExport
                         {
                             // The relative path drops the web URL plus one separator character;
                             // for a web URL of 20 characters, the substring starts at index 21.
-                            // When KSsPu is no longer than the web URL, the relative path is empty.
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            // When ObjectUrl is no longer than the web URL, the relative path is empty.
+                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
                         }
                         else
                         {
@@ -406,7 +406,7 @@ namespace ListExport
                             ej = false;
                             du = StringTable.ReadText229();
                             jt();
-                            AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                         }
 
                         // The result is checked in a fixed order: bol being false comes first,
@@ -435,7 +435,7 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
                         oList = (__n9571a7e38acef1757c493517.ExportItemInfo)objSearchResults;
-                        KSsPu = oList.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
                         ds = StringTable.ReadText232();
                         ed = true;
                         XewKZ = 0;
@@ -450,7 +450,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
 
                         }
                         else
@@ -460,7 +460,7 @@ namespace ListExport
                             ej = false;
                             du = StringTable.ReadText229();
                             jt();
-                            AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                         }
 
                         if (bol == false)
@@ -484,13 +484,13 @@ namespace ListExport
                     else if (objType == SPD.RequestManagement.RemoteObjectType.ListItem)
                     {
                         olistitem = (__n9571a7e38acef1757c493517.DocumentRecord)objSearchResults;
-                        KSsPu = olistitem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
                         ed = true;
                         el = true;
 
                         // The file name is the text after the last separator; when the separator
-                        // is absent, LastIndexOf returns -1, so the whole of KSsPu is used.
-                        strFileName = KSsPu.Substring(KSsPu.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
+                        // is absent, LastIndexOf returns -1, so the whole of ObjectUrl is used.
+                        strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
                         strFileName = TruncateFileName(strFileName);
                         strMainPath = hh + StringTable.ReadStringAt784Len2() + strFileName;
 
@@ -502,7 +502,7 @@ namespace ListExport
                             FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
                         }
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         ResultNumber = 0;
@@ -532,7 +532,7 @@ namespace ListExport
                                 dr = "";
                                 du = StringTable.ReadText229();
                                 jt();
-                                AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                             }
 
 
@@ -560,11 +560,11 @@ namespace ListExport
                     else if (objType == SPD.RequestManagement.RemoteObjectType.DocumentLibraryItem)
                     {
                         olistDocumentLibraryItem = (__n9571a7e38acef1757c493517.ExportItem)objSearchResults;
-                        KSsPu = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
                         el = true;
 
 
-                        strFileName = KSsPu.Substring(KSsPu.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
+                        strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
                         strFileName = TruncateFileName(strFileName);
                         strMainPath = hh + StringTable.ReadStringAt784Len2() + strFileName;
 
@@ -581,7 +581,7 @@ namespace ListExport
                             FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
                         }
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         ResultNumber = 0;
@@ -602,7 +602,7 @@ namespace ListExport
                                 dr = "";
                                 du = StringTable.ReadText229();
                                 jt();
-                                AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                             }
                         }
 
@@ -634,7 +634,7 @@ namespace ListExport
                             ResultNumber = -3;
                             du = StringTable.ReadText233();
                             jt();
-                            AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
 
                         }
                     }
@@ -722,8 +722,8 @@ namespace ListExport
                 {
                     dn = StringTable.ReadText226();
                     dp = StringTable.ReadText227();
-                    E1WXf = KSsPu;
-                    dq = KSsPu;
+                    LoggedObjectPath = ObjectUrl;
+                    dq = ObjectUrl;
                     ec = "";
                     OOkLy = 1;
                     dr = hh;
@@ -735,7 +735,7 @@ namespace ListExport
                     // type, it must also pass the matching object.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        objectResult = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        objectResult = currentList.KsvQaZ().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     }
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
@@ -762,10 +762,10 @@ namespace ListExport
                             du = StringTable.ReadText029();
                             ResultRemarks = StringTable.ReadText030();
                             jt();
-                            AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                             SaveSummaryRow();
                             SaveDataSetFile();
-                            Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), KSsPu });
+                            Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), ObjectUrl });
                         }
 
                     }
@@ -776,12 +776,12 @@ namespace ListExport
                         boo = 0;
 
                         oSite = (__n9571a7e38acef1757c493517.ExportContext)objectResult;
-                        KSsPu = oSite.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
 
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
@@ -790,7 +790,7 @@ namespace ListExport
                             ej = false;
                             du = StringTable.ReadText229();
                             jt();
-                            AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                            AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                         }
 
                         if (bol == false)
@@ -816,7 +816,7 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
                         oList = (__n9571a7e38acef1757c493517.ExportItemInfo)objectResult;
-                        KSsPu = oList.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
 
                         if (ExportSettings.FolderMetadataRules.Count == 1)
                         {
@@ -825,7 +825,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
@@ -859,10 +859,10 @@ namespace ListExport
                         eh = StringTable.ReadText017();
 
                         olistitem = (__n9571a7e38acef1757c493517.DocumentRecord)objectResult;
-                        KSsPu = olistitem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
                         el = true;
 
-                        strFileName = KSsPu.Substring(KSsPu.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
+                        strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
                         strFileName = TruncateFileName(strFileName);
                         strMainPath = hh + StringTable.ReadStringAt784Len2() + strFileName;
                         bon = 1;
@@ -878,7 +878,7 @@ namespace ListExport
                             FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
                         }
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         ResultNumber = 0;
@@ -898,7 +898,7 @@ namespace ListExport
                                 dr = "";
                                 du = StringTable.ReadText229();
                                 jt();
-                                AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
 
                             }
 
@@ -928,10 +928,10 @@ namespace ListExport
                         eh = StringTable.ReadText017();
 
                         olistDocumentLibraryItem = (__n9571a7e38acef1757c493517.ExportItem)objectResult;
-                        KSsPu = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
                         el = true;
 
-                        strFileName = KSsPu.Substring(KSsPu.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
+                        strFileName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(StringTable.ReadStringAt784Len2()) + 1);
                         strFileName = TruncateFileName(strFileName);
                         strMainPath = hh + StringTable.ReadStringAt784Len2() + strFileName;
 
@@ -948,7 +948,7 @@ namespace ListExport
                             FileSystemHelpers.DirectoryHelper.lDpGfZ(hh);
                         }
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         ResultNumber = 0;
@@ -968,7 +968,7 @@ namespace ListExport
                                 dr = "";
                                 du = StringTable.ReadText229();
                                 jt();
-                                AddOrUpdateItemRow(E1WXf, dr, 0, 0, 0, 0);
+                                AddOrUpdateItemRow(LoggedObjectPath, dr, 0, 0, 0, 0);
                             }
 
                         }

@@ -51,7 +51,7 @@ namespace ListExport
                     // item do not appear in this item's status row.
                     xe.ListRootUrl = sourceFile;
                     xe.hj = sourceFile;
-                    xe.KSsPu = sourceFile;
+                    xe.ObjectUrl = sourceFile;
                     xe.hv = Path.GetFileName(sourceFile);
                     xe.OOkLy = 0;
                     xe.hk = targetFolder;

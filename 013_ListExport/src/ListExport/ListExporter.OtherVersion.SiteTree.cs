@@ -648,7 +648,7 @@ namespace ListExport
                                 Prefix = "";
                                 EnsureDataColumns();
                                 LoadColumnSource(currentList, ref ColumnSet, true);
-                                KSsPu = currentList.__na125081a0ea7a5c88b26f709();
+                                ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
                                 listUrl = currentList.__na125081a0ea7a5c88b26f709();
                                 ListRootUrl = currentList.__na125081a0ea7a5c88b26f709();
                                 iRmysZ = currentList.__nec6e1c77fb34b500939e1aa0();

@@ -35,7 +35,7 @@ namespace ListExport
 
                     this.pv.mnq5sZ = this.pv.UnescapeValue(url);
                     this.pv.QHQfc = this.pv.mnq5sZ;
-                    this.pv.KSsPu = this.pv.mnq5sZ;
+                    this.pv.ObjectUrl = this.pv.mnq5sZ;
                     this.pv.YkOpB = false;
                     try
                     {
@@ -49,15 +49,15 @@ namespace ListExport
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
                         // the currentList and ppyWz left by the previous call are reused as they are.
-                        if (this.pv.JQZYnZ == string.Empty || (string.Compare(this.pv.JQZYnZ, this.pv.KSsPu, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.KSsPu.ToLower(), this.pv.JQZYnZ.ToLower() + StringTable.ReadText026())))
+                        if (this.pv.JQZYnZ == string.Empty || (string.Compare(this.pv.JQZYnZ, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.ObjectUrl.ToLower(), this.pv.JQZYnZ.ToLower() + StringTable.ReadText026())))
                         {
 
                             this.pv.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
 
                             this.pv.dn = StringTable.ReadText027();
                             this.pv.dp = StringTable.ReadText028();
-                            this.pv.E1WXf = this.pv.KSsPu;
-                            this.pv.dq = this.pv.KSsPu;
+                            this.pv.LoggedObjectPath = this.pv.ObjectUrl;
+                            this.pv.dq = this.pv.ObjectUrl;
                             this.pv.ec = "";
                             this.pv.OOkLy = 1;
                             this.pv.dr = this.pv.hh;
@@ -85,12 +85,12 @@ namespace ListExport
                                 this.pv.ResultRemarks = StringTable.ReadText030();
                                 this.pv.OOkLy = 0;
                                 this.pv.jt();
-                                this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
+                                this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
                                 this.pv.SaveSummaryRow();
                                 this.pv.YkOpB = true;
                                 this.pv.du = StringTable.ReadText031();
                                 this.pv.SaveDataSetFile();
-                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.KSsPu });
+                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.ObjectUrl });
                             }
                             else
                             {
@@ -112,14 +112,14 @@ namespace ListExport
                                     this.pv.fz = "";
                                     this.pv.eh = StringTable.ReadText017();
 
-                                    // Each branch below sets currentList, ppyWz and KSsPu from the
+                                    // Each branch below sets currentList, ppyWz and ObjectUrl from the
                                     // fetched object or from the list that owns it.
                                     if (objectType == RemoteObjectType.List)
                                     {
                                         this.pv.currentList = null;
                                         this.pv.currentList = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
                                         this.pv.ppyWz = this.pv.currentList.KsvQaZ();
-                                        this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
@@ -127,24 +127,24 @@ namespace ListExport
                                         __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
                                         this.pv.currentList = folderRecord.xmaZdZ();
                                         this.pv.ppyWz = this.pv.currentList.KsvQaZ();
-                                        this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
-                                        // This overwrites the value set just above, so KSsPu ends
+                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        // This overwrites the value set just above, so ObjectUrl ends
                                         // up as the folder's own value.
-                                        this.pv.KSsPu = folderRecord.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = folderRecord.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Item)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
                                         this.pv.currentList = itemInfo.xmaZdZ();
                                         this.pv.ppyWz = itemInfo.KsvQaZ();
-                                        this.pv.KSsPu = itemInfo.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
                                         this.pv.currentList = page.xmaZdZ();
                                         this.pv.ppyWz = this.pv.currentList.KsvQaZ();
-                                        this.pv.KSsPu = page.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
                                     }
                                 }
 
@@ -177,7 +177,7 @@ namespace ListExport
                                         this.pv.ResultNumber = -700;
                                         this.pv.du = StringTable.ReadText033();
                                         this.pv.jt();
-                                        this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
+                                        this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
                                         this.pv.SaveSummaryRow();
                                         this.pv.du = StringTable.ReadText034();
                                         this.pv.eg = StringTable.ReadText035();

@@ -270,7 +270,7 @@ namespace App.Sharepoint.Export
         internal ExportApi.ExportItem SourceItem => FolderItem;
 
         /// <summary>The address the source row names (for a folder target, the folder's).</summary>
-        internal string KSsPu => SiteUrl;
+        internal string ObjectUrl => SiteUrl;
 
         /// <summary>The column whose value names the folder an item goes to; no source row sets it.</summary>
         internal string DynamicFolder = string.Empty;

@@ -114,18 +114,18 @@ namespace ExportTasks
                 {
                     // Removing the last segment (the item name) and any trailing '/' leaves the
                     // parent's path. Its comparison form depends on the item type below: folders
-                    // compare a decoded absolute URL against KSsPu, other items compare against
+                    // compare a decoded absolute URL against ObjectUrl, other items compare against
                     // the parent's own path.
                     string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
-                        // that escaped characters match the stored KSsPu value.
+                        // that escaped characters match the stored ObjectUrl value.
                         relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.tf.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
                         // Only the one selected top-level folder passes. Any other folder is
                         // counted as skipped and is not exported.
-                        if (this.Settings.CurrentItem.KSsPu != relativeWebUrl)
+                        if (this.Settings.CurrentItem.ObjectUrl != relativeWebUrl)
                         {
                             this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();

@@ -96,7 +96,7 @@ namespace Pelvera.SPListX.Exporting
                             // Whether a physical file is exported decides which label is stored in
                             // ks for the result row.
                             ks = hw.FileOptions.ExportPhysicalFile ? bg.ayl() : bg.ayc();
-                            E1WXf = file.__na125081a0ea7a5c88b26f709();
+                            LoggedObjectPath = file.__na125081a0ea7a5c88b26f709();
                             kt = file.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                             ku = System.IO.Path.Combine(folderPath, fileName);
                             
@@ -610,7 +610,7 @@ namespace Pelvera.SPListX.Exporting
                         if (jg)
                         { 
                             rb();
-                            pq(E1WXf, ku, 1, 1, 0, 0);
+                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                         Lrplb();
 
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
 
 
                     ks = bg.apk();
-                    E1WXf = item.__na125081a0ea7a5c88b26f709();
+                    LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
                     kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                     lf = pj(item);
 
@@ -737,7 +737,7 @@ namespace Pelvera.SPListX.Exporting
                                             }
 
                                             ks = bg.axy();
-                                            E1WXf = version.__ne4c57ab5376b93f4b1464415().__na125081a0ea7a5c88b26f709();
+                                            LoggedObjectPath = version.__ne4c57ab5376b93f4b1464415().__na125081a0ea7a5c88b26f709();
                                             kt = version.__ne4c57ab5376b93f4b1464415().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                                             lf = pj(item);
                                             OOkLy = 0;
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // Version rows pass zeros for the last four
                                                 // counters, so they are logged without adding file
                                                 // counts.
-                                                pq(E1WXf + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
+                                                pq(LoggedObjectPath + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
                                             }
                                         }
                                     }
@@ -818,7 +818,7 @@ namespace Pelvera.SPListX.Exporting
                                 if ( item.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
                                 {
                                    rb();
-                                 pq(E1WXf, ku, 1, 1, 0, 0);   
+                                 pq(LoggedObjectPath, ku, 1, 1, 0, 0);   
                                 }
                             }
                         }
@@ -881,7 +881,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 lc = "";
                                 ld = pi(item);
-                                E1WXf = item.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
                                 kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                                 la = System.DateTime.Now;
                               
@@ -1014,7 +1014,7 @@ namespace Pelvera.SPListX.Exporting
                             lt = 0;
 
                             rb();
-                            pq(E1WXf, ku, 1, 1, 0, 0);
+                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
 
                         Lrplb();
@@ -1105,7 +1105,7 @@ namespace Pelvera.SPListX.Exporting
                             {
 
                                 attachment = item.__nfc0d25438ea2676ecba47270().QmDoL(attachmentName);
-                                E1WXf = attachment.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = attachment.__na125081a0ea7a5c88b26f709();
                                 jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
                                 lc = jc.ToString();
 
@@ -1167,11 +1167,11 @@ namespace Pelvera.SPListX.Exporting
                                 rb();
                                 if (alreadyExists == true && isWritten == false)
                                 {
-                                    pq(E1WXf, ku, 0, 0, 0, 0);
+                                    pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 }
                                 else
                                 {
-                                    pq(E1WXf, ku, 0, 0, 1, 1);
+                                    pq(LoggedObjectPath, ku, 0, 0, 1, 1);
                                 }
                             }
                         }
@@ -1186,7 +1186,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             kx = bg.axv();
                             rb();
-                            pq(E1WXf, ku, 1, 1, 0, 0);
+                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                     }
                 }

@@ -117,7 +117,7 @@ namespace Pelvera.SPListX.Exporting
                     this.kr = bg.aov();
                     this.ks = bg.aow();
                     this.kt = location.__na125081a0ea7a5c88b26f709(); //location.ItemUrl;
-                    this.E1WXf = itemUrl + bg.җ();
+                    this.LoggedObjectPath = itemUrl + bg.җ();
 
                     this.ku = folderPath;
                     this.lf = location.BYp5WZ();

@@ -354,7 +354,7 @@ namespace Pelvera.SPListX.Exporting {
                             kr = bg.aov();
                             ks = bg.apt();
                             kt = currentList.__na125081a0ea7a5c88b26f709();
-                            E1WXf = string.Concat(currentList.__na125081a0ea7a5c88b26f709(), bg.җ());
+                            LoggedObjectPath = string.Concat(currentList.__na125081a0ea7a5c88b26f709(), bg.җ());
                             ku = folderPath;
                             lf = list.BYp5WZ();
                             OOkLy = 1;
@@ -483,7 +483,7 @@ namespace Pelvera.SPListX.Exporting {
                                 itemName = pj(closure.IKGNs.__n0e1977c003de40bf4804af25());
                                 jZmJJZ(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
                                 CZZm0Z(folderUrl);
-                                E1WXf = string.Concat(folderUrl, bg.җ());
+                                LoggedObjectPath = string.Concat(folderUrl, bg.җ());
                                 OOkLy = 1;
                                 lq = 0;
                                 lr = 0;
@@ -527,7 +527,7 @@ namespace Pelvera.SPListX.Exporting {
                 ListExporter.ListCollector<ListExporter.ae> itemRequest = null;
                 kr = bg.apj();
                 ks = bg.apk();
-                E1WXf = displayName;
+                LoggedObjectPath = displayName;
                 ku = folderPath;
                 Lrplb();
                 // A single item rule always means "export if satisfied", and this setting is
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting {
                     ListExporter.ListCollector<ListExporter.ab> rootItemRequest = null;
                     kr = bg.apm();
                     ks = bg.brf();
-                    E1WXf = displayName;
+                    LoggedObjectPath = displayName;
                     ku = folderPath;
                     Lrplb();
                     if (hw.ItemMetadataRules.Count == 1) {
@@ -623,7 +623,7 @@ namespace Pelvera.SPListX.Exporting {
                 ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler> folderRequest = null;
                 kr = bg.apo();
                 ks = bg.app();
-                E1WXf = displayName;
+                LoggedObjectPath = displayName;
                 ku = folderPath;
                 Lrplb();
                 // This check reads the folder rule count, and what it changes is the folder

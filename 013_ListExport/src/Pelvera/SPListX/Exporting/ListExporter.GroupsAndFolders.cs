@@ -281,7 +281,7 @@ namespace Pelvera.SPListX.Exporting
                     dw = b.ar.vq();
                     dx = b.ar.vr();
                     dy = folder.__na125081a0ea7a5c88b26f709();
-                    E1WXf = folderTitle + b.ar.vp();
+                    LoggedObjectPath = folderTitle + b.ar.vp();
                     dz = targetPath;
                     ek = folder.BYp5WZ();
                     OOkLy = 1;
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                         listFileName = kg(folder.__n0e1977c003de40bf4804af25());
                                         jZmJJZ(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
                                         CZZm0Z(folderTitle);
-                                        E1WXf = folderTitle + b.ar.vp();
+                                        LoggedObjectPath = folderTitle + b.ar.vp();
                                         OOkLy = 1;
                                         ev = 0;
                                         ew = 0;
@@ -458,7 +458,7 @@ namespace Pelvera.SPListX.Exporting
                                             dw = b.ar.vq();
                                             dx = b.ar.wc();
                                             dy = folder.__na125081a0ea7a5c88b26f709();
-                                            E1WXf = folderTitle + b.ar.vp();
+                                            LoggedObjectPath = folderTitle + b.ar.vp();
                                             dz = targetPath;
                                             ek = listItem.BYp5WZ();
                                             OOkLy = 1;
@@ -594,7 +594,7 @@ namespace Pelvera.SPListX.Exporting
                             itemRequest = null;
                             dw = b.ar.wj();
                             dx = b.ar.wk();
-                            E1WXf = folderTitle;
+                            LoggedObjectPath = folderTitle;
                             dz = targetPath;
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
@@ -633,7 +633,7 @@ namespace Pelvera.SPListX.Exporting
                             alternateItemRequest = null;
                             dw = b.ar.wn();
                             dx = b.ar.wo();
-                            E1WXf = folderTitle;
+                            LoggedObjectPath = folderTitle;
                             dz = targetPath;
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
@@ -678,7 +678,7 @@ namespace Pelvera.SPListX.Exporting
                         folderRequest = null;
                         dw = b.ar.wr();
                         dx = b.ar.ws();
-                        E1WXf = folderTitle;
+                        LoggedObjectPath = folderTitle;
                         dz = targetPath;
                         Lrplb();
                         if (fz.FolderRuleSettings.ApplyExportCondition && fz.FolderMetadataRules.Count > 0 && fz.FolderRuleSettings.ExportIfRuleSatisfied)

@@ -51,7 +51,7 @@ namespace Pelvera.SPListX.Exporting
                     // the format string of bg.akk() in this exact order.
                     jy.WriteLine(
                         bg.akk(), IpAddress,
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
 
                     jy.Flush();
@@ -99,7 +99,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     jz.WriteLine(bg.akh(),
                     IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx));
@@ -175,7 +175,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     YPqf0Z.WriteLine(bg.ake(),
                         IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(QHQfc),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt),
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lk));
                     YPqf0Z.Flush();
                 }
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
                 // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (ZLQ3L == bg.aex())
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {
@@ -598,12 +598,12 @@ namespace Pelvera.SPListX.Exporting
             string tempSite = string.Empty;
             try
             {
-                // The site key comes from currentList when it exists, otherwise from KSsPu when ZLQ3L
+                // The site key comes from currentList when it exists, otherwise from ObjectUrl when ZLQ3L
                 // matches bg.aex(), otherwise empty.
                 if (currentList != null)
                     tempSite = currentList.__na125081a0ea7a5c88b26f709();
                 else if (ZLQ3L == bg.aex())
-                    tempSite = KSsPu;
+                    tempSite = ObjectUrl;
                 else
                     tempSite = "";
                 // A new track row is added when there is none yet or when the site differs from
@@ -612,14 +612,14 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
-                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                    ZKG82Z = S7Jev.Rows.Add(kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
-                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                    ZKG82Z.ItemArray = new object[] { kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky};
                 }
                 S7Jev.AcceptChanges();

@@ -1020,13 +1020,13 @@ namespace Pelvera.SPListX.Exporting
                                 lf = list.BYp5WZ();
                                 OOkLy = 1;
                                 kt = list.__na125081a0ea7a5c88b26f709();
-                                E1WXf = list.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = list.__na125081a0ea7a5c88b26f709();
                                 ResultNumber = 1;
                                 ResultRemarks = le;
                                 lj = string.Concat(bg.azd(), list.__na125081a0ea7a5c88b26f709(), bg.ο());
                                 rb();
                                 ResultRemarks = le;
-                                pq(E1WXf, ku, 0.0, 0.0, 0.0, 0.0);
+                                pq(LoggedObjectPath, ku, 0.0, 0.0, 0.0, 0.0);
                             }
                         }
                     }

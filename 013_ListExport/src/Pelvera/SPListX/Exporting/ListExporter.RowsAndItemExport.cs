@@ -397,7 +397,7 @@ namespace Pelvera.SPListX.Exporting
                        this.ek = p_list.BYp5WZ();
                         this.OOkLy = 1;
                        this.dy = p_list.__na125081a0ea7a5c88b26f709();
-                       this.E1WXf = p_list.__na125081a0ea7a5c88b26f709();
+                       this.LoggedObjectPath = p_list.__na125081a0ea7a5c88b26f709();
                        this.ResultNumber = 1;
                       this.ResultRemarks = this.ej;
                        this.eo = string.Concat(b.ar.agh(), p_list.__na125081a0ea7a5c88b26f709(), b.ar.љ());
@@ -405,7 +405,7 @@ namespace Pelvera.SPListX.Exporting
                        // ResultRemarks is set again after it() so kl is given ej whatever it() left in the
                        // field.
                        this.ResultRemarks = this.ej;
-                       this.kl(this.E1WXf, this.dz, 0d, 0d, 0d, 0d);
+                       this.kl(this.LoggedObjectPath, this.dz, 0d, 0d, 0d, 0d);
                    }
                }
            }
@@ -565,7 +565,7 @@ namespace Pelvera.SPListX.Exporting
                     this.ev++;
                     this.dw = b.ar.afp();
                     this.dx = (this.fz.FileOptions.ExportPhysicalFile) ? b.ar.afq() : b.ar.aff();
-                    this.E1WXf = t_ItemSPListX.__na125081a0ea7a5c88b26f709();
+                    this.LoggedObjectPath = t_ItemSPListX.__na125081a0ea7a5c88b26f709();
                     this.dy = t_ItemSPListX.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                     // exportedFileName is still empty here, and Path.Combine with an empty second
                     // part returns the first, so dz is the item folder itself.
@@ -928,7 +928,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.gu)
                 {
                     this.it();
-                    this.kl(this.E1WXf, this.dz, 1d, 1d, 0d, 0d);
+                    this.kl(this.LoggedObjectPath, this.dz, 1d, 1d, 0d, 0d);
                 }
                 Lrplb();
                 this.gt = DateTime.Now;

@@ -113,7 +113,7 @@ namespace Pelvera.SPListX.Exporting
                     dm = be.ats();
                     dn = be.att();
                     dp = listItem.__na125081a0ea7a5c88b26f709();
-                    E1WXf = tempList + be.afq();
+                    LoggedObjectPath = tempList + be.afq();
                     dq = saveDirectory;
                     eb = listItem.BYp5WZ();
                     OOkLy = 1;
@@ -192,7 +192,7 @@ namespace Pelvera.SPListX.Exporting
                                         jZmJJZ(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
                                         CZZm0Z(tempList);
 
-                                        E1WXf = tempList + be.afq();
+                                        LoggedObjectPath = tempList + be.afq();
                                         OOkLy = 1;
                                         em = 0;
                                         en = 0;
@@ -403,7 +403,7 @@ namespace Pelvera.SPListX.Exporting
                                             dm = be.ats();
                                             dn = be.aud();
                                             dp = listItem.__na125081a0ea7a5c88b26f709();
-                                            E1WXf = tempList + be.afq();
+                                            LoggedObjectPath = tempList + be.afq();
                                             dq = saveDirectory;
                                             eb = listItemHasFolderStructureInformationFlag.BYp5WZ();
                                             OOkLy = 1;
@@ -600,7 +600,7 @@ namespace Pelvera.SPListX.Exporting
                             ListCollector<t> itemsRequest = null;
                             dm = be.auj();
                             dn = be.auk();
-                            E1WXf = tempList;
+                            LoggedObjectPath = tempList;
                             dq = saveDirectory;
                             Lrplb();
                             // With exactly one item rule, ExportIfRuleSatisfied is forced on in
@@ -669,7 +669,7 @@ namespace Pelvera.SPListX.Exporting
                             ListCollector<p> userItemsRequest = null;
                             dm = be.aum();
                             dn = be.aun();
-                            E1WXf = tempList;
+                            LoggedObjectPath = tempList;
                             dq = saveDirectory;
                             Lrplb();
                             if (hc.ItemMetadataRules.Count == 1)
@@ -740,7 +740,7 @@ namespace Pelvera.SPListX.Exporting
                         ListCollector<FilesAndFoldersHandler> foldersRequest = null;
                         dm = be.aup();
                         dn = be.auq();
-                        E1WXf = tempList;
+                        LoggedObjectPath = tempList;
                         dq = saveDirectory;
                         Lrplb();
                         if (hc.FolderMetadataRules.Count == 1)

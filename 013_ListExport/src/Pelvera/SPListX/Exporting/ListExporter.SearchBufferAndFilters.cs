@@ -38,7 +38,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else if (ZLQ3L == b.ar.bam())
                 {
-                    stringFieldValue = KSsPu;
+                    stringFieldValue = ObjectUrl;
                 }
                 else
                 {
@@ -55,7 +55,7 @@ namespace Pelvera.SPListX.Exporting
                     // The column order of this array must match the columns of the tracking table
                     // exactly; adding or moving a field here without changing the table schema
                     // makes Rows.Add throw, and the catch below would hide it.
-                    ZKG82Z = S7Jev.Rows.Add(new object[]{dv, E1WXf.ToLower(), dz,
+                    ZKG82Z = S7Jev.Rows.Add(new object[]{dv, LoggedObjectPath.ToLower(), dz,
                         stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb, fc, fd,
                         NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,ResultRemarks,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
@@ -68,7 +68,7 @@ namespace Pelvera.SPListX.Exporting
                     // Replacing ItemArray rewrites every column of the existing row, so the values
                     // in this array must stay in the same order as the ones used by Rows.Add
                     // above.
-                    ZKG82Z.ItemArray = new object[]{dv, E1WXf.ToLower(), dz,
+                    ZKG82Z.ItemArray = new object[]{dv, LoggedObjectPath.ToLower(), dz,
                     stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb,
                     fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,ResultRemarks,fl,ed};
                 }
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
             _eventSource = new __na963f81adc3205f5338c655e.ExportEventSource();
             TBRI1Z = string.Empty;
             dq = string.Empty;
-            E1WXf = b.ar.aab();
+            LoggedObjectPath = b.ar.aab();
             ed = string.Empty;
             ee = string.Empty;
             el = true;
@@ -458,20 +458,20 @@ namespace Pelvera.SPListX.Exporting
                             ga.Columns.Clear();
                         }
 
-                        KSsPu = (DBNull.Value.Equals(searchResultRow[b.ar.vj()])) ? string.Empty : searchResultRow[b.ar.vj()].ToString();
+                        ObjectUrl = (DBNull.Value.Equals(searchResultRow[b.ar.vj()])) ? string.Empty : searchResultRow[b.ar.vj()].ToString();
 
                         // Everything from the last occurrence of the aiq marker onward is cut off
                         // the path.
-                        if (KSsPu.Contains(b.ar.aiq()))
+                        if (ObjectUrl.Contains(b.ar.aiq()))
                         {
-                            KSsPu = KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.aiq()));
+                            ObjectUrl = ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.aiq()));
                         }
 
-                        KSsPu = js(KSsPu);
+                        ObjectUrl = js(ObjectUrl);
                         // Trailing slashes are removed and backslashes become forward slashes, so
                         // later string compares and EndsWith checks see one URL form.
-                        KSsPu = KSsPu.TrimEnd(new char[] { '/' });
-                        KSsPu = KSsPu.Replace('\\', '/');
+                        ObjectUrl = ObjectUrl.TrimEnd(new char[] { '/' });
+                        ObjectUrl = ObjectUrl.Replace('\\', '/');
 
                         if (fz.FileOptions.ExportPhysicalFile)
                         {
@@ -496,24 +496,24 @@ namespace Pelvera.SPListX.Exporting
                             // path is also cut back to its last vp separator, so it names the
                             // containing object rather than the page. A path with no matching
                             // suffix is kept whole and gets the aim template.
-                            if (KSsPu.EndsWith(b.ar.aex()))
+                            if (ObjectUrl.EndsWith(b.ar.aex()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.aip();
                             }
-                            else if (KSsPu.EndsWith(b.ar.aje()))
+                            else if (ObjectUrl.EndsWith(b.ar.aje()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.aim();
                             }
-                            else if (KSsPu.EndsWith(b.ar.ajf()))
+                            else if (ObjectUrl.EndsWith(b.ar.ajf()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.ain();
                             }
-                            else if (KSsPu.EndsWith(b.ar.ф()))
+                            else if (ObjectUrl.EndsWith(b.ar.ф()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.aio();
                             }
                             else
@@ -524,8 +524,8 @@ namespace Pelvera.SPListX.Exporting
 
                         GTCDfZ(webTemplate);
 
-                        E1WXf = KSsPu;
-                        dy = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
+                        dy = ObjectUrl;
                         dz = gc;
                         eh = b.ar.Ѕ();
                         ei = b.ar.Ѕ();
@@ -539,7 +539,7 @@ namespace Pelvera.SPListX.Exporting
                         // which the continue then increments again, keeps the item budget at fn,
                         // while iResultIndex still moves on to the next row. DBNull.Value.Equals
                         // on a string is always false, so only the empty comparison matters.
-                        if (DBNull.Value.Equals(KSsPu) || KSsPu == b.ar.aab())
+                        if (DBNull.Value.Equals(ObjectUrl) || ObjectUrl == b.ar.aab())
                         {
                             iExportCounter--;
                             continue;
@@ -606,7 +606,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // The folder outcome is reported with zero counts whether creation
                                 // succeeded or failed.
-                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             }
 
                             if (flag)
@@ -656,7 +656,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     it();
 
-                                    kl(E1WXf, dz, 0, 0, 0, 0);
+                                    kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                 }
                             }
 
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                                 // Search mode applies the search rules to the item path, then runs
                                 // the query only when the search service is not REST and ig holds
                                 // no error.
-                                lv(fz.SearchRuleSettings, KSsPu);
+                                lv(fz.SearchRuleSettings, ObjectUrl);
                                 if (sEMdWZ != SearchServiceType.RestSearchService)
                                 {
                                     if (string.IsNullOrEmpty(ig))
@@ -713,7 +713,7 @@ namespace Pelvera.SPListX.Exporting
                                             it();
                                             ec = trackStatus;
 
-                                            kn(E1WXf, dz, 0, 0, 0, 0);
+                                            kn(LoggedObjectPath, dz, 0, 0, 0, 0);
                                         }
                                         else if (!string.IsNullOrEmpty(QxJ9h))
                                         {
@@ -723,7 +723,7 @@ namespace Pelvera.SPListX.Exporting
                                             SaveTrackingRow();
                                             it();
 
-                                            kl(E1WXf, dz, 0, 0, 0, 0);
+                                            kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                         }
                                         else if (fz.SearchRuleSettings.EnableSearchBuffering)
                                         {
@@ -768,7 +768,7 @@ namespace Pelvera.SPListX.Exporting
                                         fl = ExportResult.Incomplete;
                                         it();
 
-                                        kl(E1WXf, dz, 0, 0, 0, 0);
+                                        kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                     }
                                     else
                                     {
@@ -778,7 +778,7 @@ namespace Pelvera.SPListX.Exporting
                                         eo = b.ar.acw();
                                         it();
 
-                                        kl(E1WXf, dz, 0, 0, 0, 0);
+                                        kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                     }
                                 }
                                 else if (!string.IsNullOrEmpty(ib) && sEMdWZ == SearchServiceType.FullTextsearchService)
@@ -795,7 +795,7 @@ namespace Pelvera.SPListX.Exporting
                                     eo = b.ar.acw();
                                     it();
 
-                                    kl(E1WXf, dz, 0, 0, 0, 0);
+                                    kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                 }
                                 else
                                 {
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
                                     ResultNumber = -801;
                                     it();
 
-                                    kl(E1WXf, dz, 0, 0, 0, 0);
+                                    kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                 }
                             }
                             else
@@ -813,14 +813,14 @@ namespace Pelvera.SPListX.Exporting
                                 // or when the path names something other than the current list and
                                 // is not under it. Items from the same list reuse the objects
                                 // loaded already.
-                                if (listName == string.Empty || (((string.Compare(listName, KSsPu, true,
+                                if (listName == string.Empty || (((string.Compare(listName, ObjectUrl, true,
                                     CultureInfo.InvariantCulture) != 0) &&
-                                    !TextUtilities.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(KSsPu.ToLower(), listName.ToLower() + b.ar.air()))))
+                                    !TextUtilities.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
                                 {
                                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
                                     dw = b.ar.ais();
                                     dx = b.ar.ait();
-                                    E1WXf = KSsPu;
+                                    LoggedObjectPath = ObjectUrl;
                                     dz = gc;
                                     eh = b.ar.Ѕ();
                                     ei = b.ar.Ѕ();
@@ -829,7 +829,7 @@ namespace Pelvera.SPListX.Exporting
                                     // the current provider and version settings.
                                     fy = new VersionSelector(cz, db(), fz.SourceSite.Provider, OVau3Z);
                                     RemoteObjectType remoteObjectType = RemoteObjectType.Web;
-                                    Object remoteObject = WLqt4Z(KSsPu, fy, ref remoteObjectType);
+                                    Object remoteObject = WLqt4Z(ObjectUrl, fy, ref remoteObjectType);
 
                                     // A path that resolves to nothing, or to a whole web, cannot
                                     // be exported as a list item. It is recorded with status -700,
@@ -848,7 +848,7 @@ namespace Pelvera.SPListX.Exporting
                                         el = true;
                                         it();
 
-                                        kl(E1WXf, dz, 0, 0, 0, 0);
+                                        kl(LoggedObjectPath, dz, 0, 0, 0, 0);
 
                                         // The tracking row is saved with the ajt text, while the
                                         // status report above was sent with the κ text.
@@ -939,7 +939,7 @@ namespace Pelvera.SPListX.Exporting
                                                 it();
                                                 ja();
 
-                                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                                 ec = b.ar.bao();
                                                 eo = b.ar.acw();
 
@@ -986,7 +986,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (Exception exc)
                         {
-                            Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajv(), exc.Message, KSsPu);
+                            Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajv(), exc.Message, ObjectUrl);
                         }
                         // fo is set back once the item is done and progress is refreshed, even
                         // when the item threw.

@@ -50,7 +50,7 @@ namespace Pelvera.SPListX.Exporting
 							tc.ks = bg.aej();
 							tc.QHQfc = Path.GetDirectoryName(fileUrl);
 							tc.kt = fileUrl;
-							tc.E1WXf = fileUrl;
+							tc.LoggedObjectPath = fileUrl;
 							tc.lf = Path.GetFileName(fileUrl);
 							tc.OOkLy = 0;
 							tc.lc = bg.aek();
@@ -79,7 +79,7 @@ namespace Pelvera.SPListX.Exporting
 							tc.lw++;
 							tc.ResultNumber = 1;
 							tc.rb();
-							tc.pq(tc.E1WXf, tc.ku, 1d, 1d, 0d, 0d);
+							tc.pq(tc.LoggedObjectPath, tc.ku, 1d, 1d, 0d, 0d);
 
 							// The size of the written file feeds the limit tracker before the
 							// result is chosen.

@@ -83,9 +83,9 @@ namespace Pelvera.SPListX.Exporting
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
                                 CwoPMZ(listInfo, ref ColumnSet, true);
-                                KSsPu = listInfo.__na125081a0ea7a5c88b26f709();
+                                ObjectUrl = listInfo.__na125081a0ea7a5c88b26f709();
                                 currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
-                                E1WXf = listInfo.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = listInfo.__na125081a0ea7a5c88b26f709();
                                 iRmysZ = listInfo.__nec6e1c77fb34b500939e1aa0();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
@@ -114,7 +114,7 @@ namespace Pelvera.SPListX.Exporting
                                 kx = bg.agj();
                                 lj = bg.agl();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 ri();
                                 kx = bg.bar();
                                 rj();
@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
-                    object remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
@@ -165,7 +165,7 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                        KSsPu = web.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         kv = bg.ψ();
                         lg = true;
                         XewKZ = 0;
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -183,7 +183,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         // The order of these checks sets priority: a false bqm outranks
                         // cancellation, and cancellation outranks the evaluation check. Only one
@@ -203,7 +203,7 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                        KSsPu = list.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         kv = bg.ban();
                         lg = true;
                         XewKZ = 0;
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -235,12 +235,12 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Processing Folder
                         __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        KSsPu = folder.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
                         lg = true;
                         lo = true;
                         // LastIndexOf returns -1 when the separator is absent. Adding one then
                         // gives index 0, so the whole URL becomes the name.
-                        string folderName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         folderName = TruncateFileName(folderName);
                         string folderPath = ia + bg.җ() + folderName;
                         bqo = 1;
@@ -249,7 +249,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
                         ResultNumber = 0;
@@ -273,7 +273,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         // The local reference is dropped once the folder has been handled.
@@ -291,9 +291,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Establish Item for Processing
                         __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        KSsPu = item.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
                         lo = true;
-                        string itemName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
                         string itemPath = ia + bg.җ() + itemName;
                         bqo = 1;
@@ -304,7 +304,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
                         ResultNumber = 0;
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -342,7 +342,7 @@ namespace Pelvera.SPListX.Exporting
                         ResultNumber = -3;
                         kx = bg.bao();
                         rb();
-                        pq(E1WXf, ku, 0, 0, 0, 0);
+                        pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                     }
                 }
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
@@ -384,7 +384,7 @@ namespace Pelvera.SPListX.Exporting
         }
         /// <summary>
         /// Exports one search hit. When objectType is the default value, the object is resolved
-        /// from KSsPu first. Failures are logged and give None.
+        /// from ObjectUrl first. Failures are logged and give None.
         /// </summary>
         internal ListExporter.ProcessState ProcessSearchResult(string sitePath, RemoteObjectType objectType, object remoteObject)
         {
@@ -399,8 +399,8 @@ namespace Pelvera.SPListX.Exporting
                 {
                     kr = bg.bai();
                     ks = bg.baj();
-                    E1WXf = KSsPu;
-                    kt = KSsPu;
+                    LoggedObjectPath = ObjectUrl;
+                    kt = ObjectUrl;
                     lf = "";
                     OOkLy = 1;
                     ku = ia;
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
                     // up here by URL.
                     if (objectType == default(RemoteObjectType))
                     {
-                        remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     }
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
@@ -431,10 +431,10 @@ namespace Pelvera.SPListX.Exporting
                             kx = bg.agf();
                             ResultRemarks = bg.agg();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             ri();
                             rj();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), KSsPu);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == RemoteObjectType.SPWeb && hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow)
@@ -442,10 +442,10 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                        KSsPu = web.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -454,7 +454,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -470,12 +470,12 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                        KSsPu = list.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -498,9 +498,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         lk = bg.afv();
                         __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        KSsPu = folder.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
                         lo = true;
-                        string folderName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         folderName = TruncateFileName(folderName);
                         string folderPath = ia + bg.җ() + folderName;
                         bqo = 1;
@@ -511,7 +511,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
                         ResultNumber = 0;
@@ -530,7 +530,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -548,9 +548,9 @@ namespace Pelvera.SPListX.Exporting
                         lk = bg.afv();
                         // Establish Item for Processing
                         __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        KSsPu = item.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
                         lo = true;
-                        string itemName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
                         string itemPath = ia + bg.җ() + itemName;
                         bqo = 1;
@@ -561,7 +561,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
                         ResultNumber = 0;
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;

@@ -60,8 +60,8 @@ namespace Pelvera.SPListX.Exporting
                 {
                     dw = b.ar.ahj();
                     dx = b.ar.ahk();
-                    E1WXf = KSsPu;
-                    dy = KSsPu;
+                    LoggedObjectPath = ObjectUrl;
+                    dy = ObjectUrl;
                     ek = "";
                     OOkLy = 1;
                     dz = gc;
@@ -71,7 +71,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
 
                     RemoteObjectType objectType = (RemoteObjectType)0;
-                    object requestObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object requestObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
@@ -95,10 +95,10 @@ namespace Pelvera.SPListX.Exporting
                             ResultRemarks = b.ar.aho();
 
                             it();
-                            kl(E1WXf, dz, 0, 0, 0, 0);
+                            kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             ja();
                             jb();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), KSsPu);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == (RemoteObjectType)2 && fz.SearchRuleSettings.SearchEnumeration == SearchRuleSettings.SearchEnumerationType.SearchByMethod)
@@ -107,15 +107,15 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         var eListManager = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)requestObject;
-                        KSsPu = eListManager.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = eListManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))
                         {
                             // The Substring removes the root prefix and the one separator
                             // character after it. With a prefix of length 20, the relative path
-                            // starts at index 21. When KSsPu is no longer than the prefix, the
+                            // starts at index 21. When ObjectUrl is no longer than the prefix, the
                             // relative path is empty.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)),
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -126,7 +126,7 @@ namespace Pelvera.SPListX.Exporting
                             er = false;
                             ec = b.ar.wi();
                             it();
-                            kl(E1WXf, dz, 0, 0, 0, 0);
+                            kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                         }
 
                         // The order of these checks sets precedence: a failed run (azp false)
@@ -147,11 +147,11 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         var eListViewManager = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)requestObject;
-                        KSsPu = eListViewManager.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = eListViewManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1),
+                            sHOnLZ(ObjectUrl.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -177,19 +177,19 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ep = b.ar.ahl();
                         var folderListItem = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)requestObject;
-                        KSsPu = folderListItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folderListItem.__na125081a0ea7a5c88b26f709();
 
                         et = true;
                         // When the separator is missing, LastIndexOf returns -1 and the +1 makes
                         // it 0, so the whole path is used as the name.
-                        string enteredFolder = KSsPu.Substring(KSsPu.LastIndexOf(b.ar.vp()) + 1);
+                        string enteredFolder = ObjectUrl.Substring(ObjectUrl.LastIndexOf(b.ar.vp()) + 1);
                         enteredFolder = TrimFileNameIfExpected(enteredFolder);
                         string rootFolder = gc + b.ar.vp() + enteredFolder;
 
                         azr = 1;
                         azs = 0;
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
                         ResultNumber = 0;
@@ -209,7 +209,7 @@ namespace Pelvera.SPListX.Exporting
                                 dz = "";
                                 ec = b.ar.wi();
                                 it();
-                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             }
                         }
 
@@ -229,19 +229,19 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ep = b.ar.ahl();
                         var fileListItem = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)requestObject;
-                        KSsPu = fileListItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = fileListItem.__na125081a0ea7a5c88b26f709();
 
                         et = true;
                         // As with folders, a path with no separator gives index 0, and the whole
                         // path is taken as the file name before trimming.
-                        string enteredFile = KSsPu.Substring(KSsPu.LastIndexOf(b.ar.vp()) + 1);
+                        string enteredFile = ObjectUrl.Substring(ObjectUrl.LastIndexOf(b.ar.vp()) + 1);
                         enteredFile = TrimFileNameIfExpected(enteredFile);
                         string rootFolder = gc + b.ar.vp() + enteredFile;
 
                         azr = 1;
                         azs = 0;
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
                         ResultNumber = 0;
@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
                                 dz = "";
                                 ec = b.ar.wi();
                                 it();
-                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             }
                         }
 
