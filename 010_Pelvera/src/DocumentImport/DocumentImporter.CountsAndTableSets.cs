@@ -720,9 +720,9 @@ namespace DocumentImport
 			string libraryName = string.Empty;
 			try
 			{
-				if (fo4tZ != null)
+				if (libraryIdentity != null)
 				{
-					libraryName = fo4tZ.deu;
+					libraryName = libraryIdentity.deu;
 				}
 				else
 				{

@@ -232,7 +232,7 @@ namespace DocumentImport {
                                         relativeUrl = locatedItem.__nd8854e557838932bfe799d76().RelativeUrl;
                                     }
                                     // relativeUrl stays empty when the locator finds nothing.
-                                    result = folderItem.UpdateItem(fo4tZ, relativeUrl);
+                                    result = folderItem.UpdateItem(libraryIdentity, relativeUrl);
                                 }
                                 catch (global::System.Exception updateEx)
                                 {
@@ -1184,7 +1184,7 @@ namespace DocumentImport {
                 {
                     // Only when Fs2nrZ is set is the document reset and, if it is not checked out,
                     // prepared first.
-                    if (fo4tZ.Fs2nrZ)
+                    if (libraryIdentity.Fs2nrZ)
                     {
                         document.ResetStatus();
                         if (!document.IsCheckedOut)

@@ -6,7 +6,7 @@ namespace ListExport
 {
     internal partial class MetadataColumnSelector
     {
-        private __n9571a7e38acef1757c493517.ExportContext fo4tZ;
+        private __n9571a7e38acef1757c493517.ExportContext libraryIdentity;
         private List<__n9571a7e38acef1757c493517.ColumnDefinition> uu;
         private Dictionary<string, __n9571a7e38acef1757c493517.ColumnDefinition> ut;
     }

@@ -40,14 +40,14 @@ namespace ListExport
             missingColumnsMessage = string.Empty;
             try
             {
-                fo4tZ = context;
+                libraryIdentity = context;
                 uu = new List<__n9571a7e38acef1757c493517.ColumnDefinition>();
                 ut = new Dictionary<string, __n9571a7e38acef1757c493517.ColumnDefinition>();
                 foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in columns)
                 {
                     try
                     {
-                        uu.Add(fo4tZ.__nec6e1c77fb34b500939e1aa0().FohdxZ(column));
+                        uu.Add(libraryIdentity.__nec6e1c77fb34b500939e1aa0().FohdxZ(column));
                         ut[column.d6vDpZ()] = column;
                     }
                     catch (Exception ex)
@@ -74,7 +74,7 @@ namespace ListExport
             missingColumnsMessage = string.Empty;
             try
             {
-                fo4tZ = context;
+                libraryIdentity = context;
                 if (exportAll)
                 {
                     exportOption = MetadataOptions.ExportMetadataColumnsOptions.ExportAll;
@@ -93,7 +93,7 @@ namespace ListExport
                         case MetadataOptions.ExportMetadataColumnsOptions.ExportAll:
                             try
                             {
-                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in fo4tZ.__nec6e1c77fb34b500939e1aa0())
+                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.__nec6e1c77fb34b500939e1aa0())
                                 {
                                     try
                                     {
@@ -115,7 +115,7 @@ namespace ListExport
                         case MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined:
                             try
                             {
-                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in fo4tZ.__nec6e1c77fb34b500939e1aa0())
+                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.__nec6e1c77fb34b500939e1aa0())
                                 {
                                     try
                                     {
@@ -140,7 +140,7 @@ namespace ListExport
                                     // ItemSource use, and adds that column even if the filter
                                     // above rejected it. Dictionary.Add throws when the key is
                                     // already present; that throw is caught and logged.
-                                    defaultColumn = fo4tZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.Ж());
+                                    defaultColumn = libraryIdentity.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.Ж());
                                     if (defaultColumn != null && !uu.Contains(defaultColumn))
                                     {
                                         uu.Add(defaultColumn);
@@ -177,7 +177,7 @@ namespace ListExport
                                             // in the lookup, so readers of ColumnLookup must allow
                                             // for null.
                                             ut.Add(columnName, null);
-                                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in fo4tZ.__nec6e1c77fb34b500939e1aa0())
+                                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.__nec6e1c77fb34b500939e1aa0())
                                             {
                                                 try
                                                 {
@@ -264,7 +264,7 @@ namespace ListExport
 
         public __n9571a7e38acef1757c493517.ExportContext Source
         {
-            get { return fo4tZ; }
+            get { return libraryIdentity; }
         }
 
         public System.Collections.ObjectModel.ReadOnlyCollection<__n9571a7e38acef1757c493517.ColumnDefinition> Columns
@@ -298,7 +298,7 @@ namespace ListExport
         /// </summary>
         public void Dispose()
         {
-            fo4tZ = null;
+            libraryIdentity = null;
             ut = null;
             if (uu != null)
             {

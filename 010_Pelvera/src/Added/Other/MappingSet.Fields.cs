@@ -11,12 +11,12 @@ namespace App.Importing
 {
     public partial class MappingSet
     {
-        private FileIdentity fo4tZ;
+        private FileIdentity libraryIdentity;
         private ColumnMappingSettings aet;
         private Dictionary<CacheKey, string> aes;
         private Dictionary<DataColumn, CacheKey> aeo;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, jwPwW, aen, mflXy;
-        private List<CacheKey> aeg, SG0O7, dIif0;
+        private List<CacheKey> aeg, systemMetadataFields, dIif0;
         private Dictionary<string, CacheKey> aep, aer;
         private Dictionary<CacheKey, StringCollection> aeq;
         private Dictionary<CacheKey, CacheKey> irKOQZ;

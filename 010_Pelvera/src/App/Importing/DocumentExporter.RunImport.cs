@@ -335,7 +335,7 @@ namespace App.Importing
                       fileRecordSize = this.BytesToKilobytes(new FileInfo(folderName).Length);
                       if (this.IsSystemFile(folderName))
                       {
-                          this.CountFolderItem(num3, this.fo4tZ.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                          this.CountFolderItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
                           ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.bsa(), new object[] { num3, folderName, ImportMessages.bsb() });
                           return;
                       }
@@ -375,7 +375,7 @@ namespace App.Importing
                               entry.Tag = ImportMessages.boz();
                           }
                           entry.Category = msg;
-                          this.CountFileItem(num3, this.fo4tZ.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                          this.CountFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
                           this.WriteEntryLine(entry);
                           return;
                       }
@@ -406,12 +406,12 @@ namespace App.Importing
                                   }
                                   string str33 = this.BuildFolderName(folderName, str32, string.Empty, true, null, ref nameValid, ref msg);
                                   string str34 = directoryRelativeUrl + ImportMessages.bow() + str33;
-                                  functionMM = this.fo4tZ.__n605f9407d1c0af6311c4b237(str32, str34);
+                                  functionMM = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str32, str34);
                                   ResponseState state = new ResponseState();
                                   state.Title = folderName;
                                   state.Message = path;
                                   state.Options = e;
-                                  state.Body = this.fo4tZ;
+                                  state.Body = this.libraryIdentity;
                                   state.Request = functionMM;
                                   state.StatusCode = num3;
                                   state.HasBody = flag3;
@@ -429,7 +429,7 @@ namespace App.Importing
                                       {
                                           entry.Tag = ImportMessages.boz();
                                       }
-                                      this.CountFileItem(num3, this.fo4tZ.__na125081a0ea7a5c88b26f709(), fileRecordSize);
+                                      this.CountFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), fileRecordSize);
                                       this.WriteEntryLine(entry);
                                       return;
                                   }
@@ -451,7 +451,7 @@ namespace App.Importing
                       // If the name-building step threw, str11 is still empty here and the target
                       // URL ends at the folder.
                       str12 = directoryRelativeUrl + ImportMessages.bow() + str11;
-                      filePath = this.fo4tZ.r0cFN(str11, str12);
+                      filePath = this.libraryIdentity.r0cFN(str11, str12);
                       context.Title = folderName;
                       context.Source = str3;
                       context.Mode = str12;
@@ -522,7 +522,7 @@ namespace App.Importing
                       // already recorded in dy is walked even if it is a system folder.
                       if (flag2 && this.IsSystemDirectory(folderName))
                       {
-                          this.ProcessFileItem(num3, this.fo4tZ.__na125081a0ea7a5c88b26f709(), folderName, string.Empty, string.Empty);
+                          this.ProcessFileItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), folderName, string.Empty, string.Empty);
                           ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.bgn(), ImportMessages.bsa(), new object[] { num3, folderName, ImportMessages.bsk() });
                           return;
                       }
@@ -554,12 +554,12 @@ namespace App.Importing
                               {
                                   string str40 = this.BuildFolderName(folderName, segment, string.Empty, true, null, ref nameValid, ref msg);
                                   str39 = directoryRelativeUrl + ImportMessages.bow() + str40;
-                                  functionMM = this.fo4tZ.__n605f9407d1c0af6311c4b237(segment, str39);
+                                  functionMM = this.libraryIdentity.__n605f9407d1c0af6311c4b237(segment, str39);
                                   ResponseState state = new ResponseState();
                                   state.Title = folderName;
                                   state.Message = path;
                                   state.Options = e;
-                                  state.Body = this.fo4tZ;
+                                  state.Body = this.libraryIdentity;
                                   state.Request = functionMM;
                                   state.StatusCode = num3;
                                   state.HasBody = false;
@@ -577,7 +577,7 @@ namespace App.Importing
                                       {
                                           entry.Tag = ImportMessages.bso();
                                       }
-                                      this.ProcessFolderItem(num3, this.fo4tZ.__na125081a0ea7a5c88b26f709(), folderName, functionMM.__na125081a0ea7a5c88b26f709(), string.Empty);
+                                      this.ProcessFolderItem(num3, this.libraryIdentity.__na125081a0ea7a5c88b26f709(), folderName, functionMM.__na125081a0ea7a5c88b26f709(), string.Empty);
                                       this.WriteEntryLine(entry);
                                       return;
                                   }
@@ -604,7 +604,7 @@ namespace App.Importing
                   {
                       // str38 is still empty here if BuildFolderName threw earlier.
                       str39 = directoryRelativeUrl + ImportMessages.bow() + str38;
-                      functionMinFile = this.fo4tZ.__n605f9407d1c0af6311c4b237(str38, str39);
+                      functionMinFile = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str38, str39);
                   }    
                   catch (Exception exception9)
                   {
@@ -626,7 +626,7 @@ namespace App.Importing
                                   folderState.Title = folderName;
                                   folderState.Message = path;
                                   folderState.Options = e;
-                                  folderState.Body = this.fo4tZ;
+                                  folderState.Body = this.libraryIdentity;
                                   folderState.Request = functionMinFile;
                                   folderState.StatusCode = num3;
                                   folderState.HasBody = true;
@@ -780,7 +780,7 @@ namespace App.Importing
                                   }
                                   string str46 = this.BuildFolderName(folderName, str47, string.Empty, true, null, ref nameValid, ref msg);
                                   string str48 = directoryRelativeUrl + ImportMessages.bow() + str46;
-                                  ContentItem functionMM3 = this.fo4tZ.__n605f9407d1c0af6311c4b237(str47, str48);
+                                  ContentItem functionMM3 = this.libraryIdentity.__n605f9407d1c0af6311c4b237(str47, str48);
                                   // GetDataRowValues is called again for every segment, and each
                                   // call replaces migrationProperties.
                                   migrationProperties = this.GetDataRowValues(folderName, path, num3, true);
@@ -790,7 +790,7 @@ namespace App.Importing
                                       segmentState.Title = folderName;
                                       segmentState.Message = path;
                                       segmentState.Options = e;
-                                      segmentState.Body = this.fo4tZ;
+                                      segmentState.Body = this.libraryIdentity;
                                       segmentState.Request = functionMM3;
                                       segmentState.StatusCode = num3;
                                       segmentState.HasBody = flag4;

@@ -326,11 +326,11 @@ namespace App.Importing
 						}
 						if (isCompleted)
 						{
-							ProcessFolderItem(folderLibIDAsFlId, fo4tZ.__na125081a0ea7a5c88b26f709(), "", "", "");
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
 						}
 						else
 						{
-							ProcessFolderItem(folderLibIDAsFlId, fo4tZ.__na125081a0ea7a5c88b26f709(), parentPath, spTargetItem.__na125081a0ea7a5c88b26f709(), errorText);
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), parentPath, spTargetItem.__na125081a0ea7a5c88b26f709(), errorText);
 						}
 					}
 					// For complete responses, a successful import is logged only when it was
@@ -531,7 +531,7 @@ namespace App.Importing
 			{
 				llCtxObj = query;
 				impResult = llCtxObj.Prefix;
-				identity = fo4tZ;
+				identity = libraryIdentity;
 				exErrorMsg = llCtxObj.Folder;
 				nwCurPath = GetRelativePath(identity, exErrorMsg);
 				llItemProps = GetDataRowValues(exErrorMsg, exErrorMsg, llCtxObj.MaxItems, true);

@@ -39,7 +39,7 @@ namespace App.Importing
 
 
         /// <summary>
-        /// Builds every mapping table in one pass over fo4tZ's fields. There are four paths. Mode
+        /// Builds every mapping table in one pass over libraryIdentity's fields. There are four paths. Mode
         /// zero with any option but ImportSelected matches fields to source columns, or only
         /// classifies them when columns is null. Mode zero with ImportSelected only classifies
         /// fields. Any other mode uses the user mappings in settings: with ImportSelected they are
@@ -74,7 +74,7 @@ namespace App.Importing
             // the end, so no caller holds an instance whose collections are still null.
             try
             {
-                fo4tZ = identity;
+                libraryIdentity = identity;
 
                 aeo = new Dictionary<DataColumn, CacheKey>();
 
@@ -103,7 +103,7 @@ namespace App.Importing
 
                 aeq = new System.Collections.Generic.Dictionary<CacheKey, StringCollection>();
 
-                SG0O7 = new List<CacheKey>();
+                systemMetadataFields = new List<CacheKey>();
 
                 irKOQZ = new Dictionary<CacheKey, CacheKey>();
 
@@ -120,7 +120,7 @@ namespace App.Importing
 
 
                 // The field loops run only for a non-null identity.
-                if (fo4tZ != null)
+                if (libraryIdentity != null)
                 {
                     // ColumnMappingMode is tested against 0 only; every other value takes the
                     // mapping path.
@@ -146,7 +146,7 @@ namespace App.Importing
                                 foreach (
                                     CacheKey
                                         listField in
-                                        fo4tZ
+                                        libraryIdentity
                                             .__nec6e1c77fb34b500939e1aa0()
                                 )
                                 {
@@ -406,7 +406,7 @@ namespace App.Importing
                                     CacheKey
                                         listField
                                     in
-                                        fo4tZ
+                                        libraryIdentity
                                             .__nec6e1c77fb34b500939e1aa0()
                                 )
                                 {
@@ -659,7 +659,7 @@ namespace App.Importing
                                 CacheKey
                                     listField
                                 in
-                                    fo4tZ
+                                    libraryIdentity
                                         .__nec6e1c77fb34b500939e1aa0()
                             )
                             {
@@ -830,7 +830,7 @@ namespace App.Importing
                                     CacheKey
                                         listField
                                     in
-                                        fo4tZ
+                                        libraryIdentity
                                             .__nec6e1c77fb34b500939e1aa0()
                                 )
                                 {
@@ -1221,7 +1221,7 @@ namespace App.Importing
                                     CacheKey
                                         listField
                                     in
-                                        fo4tZ
+                                        libraryIdentity
                                             .__nec6e1c77fb34b500939e1aa0()
                                 )
                                 {
@@ -1544,7 +1544,7 @@ namespace App.Importing
                         )
                         {
                             // columnsReadFailed is set only when an exception escapes the
-                            // per-field catches, for example while enumerating fo4tZ's fields. A
+                            // per-field catches, for example while enumerating libraryIdentity's fields. A
                             // failure caught for a single field does not set it, so
                             // LibraryColumnsRead can still be reported with awl() after some
                             // fields failed.
@@ -1596,7 +1596,7 @@ namespace App.Importing
         #region Properties
 
 
-        public FileIdentity Library { get { return fo4tZ; } }
+        public FileIdentity Library { get { return libraryIdentity; } }
 
         /// <summary>
         /// Returns the live list, not a copy; changes made by callers affect this instance.
@@ -1691,7 +1691,7 @@ namespace App.Importing
 
         /// <summary>
         /// The first five entries map to fixed strings. The rest look the name up through
-        /// fo4tZ.__nf5bb058c85b013f27350c177, so they need a non-null fo4tZ and their result
+        /// libraryIdentity.__nf5bb058c85b013f27350c177, so they need a non-null libraryIdentity and their result
         /// depends on that library. Unlisted names come back unchanged, and all comparisons are
         /// ordinal and case-sensitive.
         /// </summary>
@@ -1704,24 +1704,24 @@ namespace App.Importing
             else if (string.Equals(name, ImportMessages.auu())) target = ImportMessages.avr();
             else if (string.Equals(name, ImportMessages.auv())) target = ImportMessages.avs();
             else if (string.Equals(name, ImportMessages.auw())) target = ImportMessages.avt();
-            else if (string.Equals(name, ImportMessages.aux())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.aux());
-            else if (string.Equals(name, ImportMessages.auy())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.auy());
-            else if (string.Equals(name, ImportMessages.auz())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.auz());
-            else if (string.Equals(name, ImportMessages.ava())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.ava());
-            else if (string.Equals(name, ImportMessages.avb())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avb());
-            else if (string.Equals(name, ImportMessages.avc())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avc());
-            else if (string.Equals(name, ImportMessages.avd())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avd());
-            else if (string.Equals(name, ImportMessages.ave())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.ave());
-            else if (string.Equals(name, ImportMessages.avf())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avf());
-            else if (string.Equals(name, ImportMessages.avg())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avg());
-            else if (string.Equals(name, ImportMessages.avh())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avh());
-            else if (string.Equals(name, ImportMessages.avi())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avi());
-            else if (string.Equals(name, ImportMessages.avj())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avj());
-            else if (string.Equals(name, ImportMessages.avk())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avk());
-            else if (string.Equals(name, ImportMessages.avl())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avl());
-            else if (string.Equals(name, ImportMessages.avm())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avm());
-            else if (string.Equals(name, ImportMessages.avn())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avn());
-            else if (string.Equals(name, ImportMessages.avo())) target = fo4tZ.__nf5bb058c85b013f27350c177(ImportMessages.avo());
+            else if (string.Equals(name, ImportMessages.aux())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.aux());
+            else if (string.Equals(name, ImportMessages.auy())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.auy());
+            else if (string.Equals(name, ImportMessages.auz())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.auz());
+            else if (string.Equals(name, ImportMessages.ava())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.ava());
+            else if (string.Equals(name, ImportMessages.avb())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avb());
+            else if (string.Equals(name, ImportMessages.avc())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avc());
+            else if (string.Equals(name, ImportMessages.avd())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avd());
+            else if (string.Equals(name, ImportMessages.ave())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.ave());
+            else if (string.Equals(name, ImportMessages.avf())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avf());
+            else if (string.Equals(name, ImportMessages.avg())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avg());
+            else if (string.Equals(name, ImportMessages.avh())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avh());
+            else if (string.Equals(name, ImportMessages.avi())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avi());
+            else if (string.Equals(name, ImportMessages.avj())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avj());
+            else if (string.Equals(name, ImportMessages.avk())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avk());
+            else if (string.Equals(name, ImportMessages.avl())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avl());
+            else if (string.Equals(name, ImportMessages.avm())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avm());
+            else if (string.Equals(name, ImportMessages.avn())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avn());
+            else if (string.Equals(name, ImportMessages.avo())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avo());
 
 
             return target;
@@ -1784,34 +1784,34 @@ namespace App.Importing
 
 
         /// <summary>
-        /// Rebuilds SG0O7 from mappingSettings.MetadataSettings. For each option that writes a
+        /// Rebuilds systemMetadataFields from mappingSettings.MetadataSettings. For each option that writes a
         /// value into a user-chosen column, every field whose ytPx1Z() equals the chosen name
         /// (invariant culture, ignoring case) is added. Clearing first stops repeated calls from
         /// piling up entries.
         /// </summary>
         private void CollectSystemColumns()
         {
-            SG0O7.Clear();
+            systemMetadataFields.Clear();
 
             // A field that matches two settings is added twice; IsSystemColumn only tests
             // membership, so the duplicates have no effect. On an exception the list keeps
             // whatever was added before it, and the error is logged, not thrown.
             try
             {
-                // Each block checks mappingSettings again, so a null settings object leaves SG0O7
+                // Each block checks mappingSettings again, so a null settings object leaves systemMetadataFields
                 // empty instead of throwing.
                 if (mappingSettings != null && mappingSettings.MetadataSettings.FileCreatedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileCreatedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1821,13 +1821,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileModifiedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1837,13 +1837,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderCreatedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1853,13 +1853,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderModifiedDate, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1869,13 +1869,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderCreatedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1885,13 +1885,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderModifiedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1901,13 +1901,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileCreatedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1917,13 +1917,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileModifiedBy, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1933,13 +1933,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentType, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1949,13 +1949,13 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentType, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                     }
                 }
@@ -1967,19 +1967,19 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                         else
                         {
                             if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FileContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
                             {
-                                SG0O7.Add(listField);
+                                systemMetadataFields.Add(listField);
                             }
                         }
                     }
@@ -1990,19 +1990,19 @@ namespace App.Importing
                     foreach (
                         CacheKey
                             listField in
-                            fo4tZ
+                            libraryIdentity
                                 .__nec6e1c77fb34b500939e1aa0()
                     )
                     {
                         if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(listField);
+                            systemMetadataFields.Add(listField);
                         }
                         else
                         {
                             if (String.Compare(listField.ytPx1Z(), mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, true, CultureInfo.InvariantCulture) == 0)
                             {
-                                SG0O7.Add(listField);
+                                systemMetadataFields.Add(listField);
                             }
                         }
                     }
@@ -2018,15 +2018,15 @@ namespace App.Importing
 
         /// <summary>
         /// A null field counts as a system column, so callers treat it as excluded. A listed field
-        /// is logged by its ytPx1Z() every time it is queried. A null SG0O7 gives false. The answer
-        /// reflects the last CollectSystemColumns run; SG0O7 starts empty, so before any run every
+        /// is logged by its ytPx1Z() every time it is queried. A null systemMetadataFields gives false. The answer
+        /// reflects the last CollectSystemColumns run; systemMetadataFields starts empty, so before any run every
         /// non-null field gives false.
         /// </summary>
         private bool IsSystemColumn(CacheKey listField)
         {
             if (listField != null)
             {
-                if (SG0O7 != null && SG0O7.Contains(listField))
+                if (systemMetadataFields != null && systemMetadataFields.Contains(listField))
                 {
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.auo(), listField.ytPx1Z());
 

@@ -146,7 +146,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         {
             // The list is cleared first so that calling this again rebuilds it from the current
             // settings instead of adding more entries.
-            SG0O7.Clear();
+            systemMetadataFields.Clear();
             metadataSettings = taskSettings.Metadata;
             try
             {
@@ -160,7 +160,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -170,7 +170,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -180,7 +180,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -190,7 +190,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -200,7 +200,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -210,7 +210,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -220,7 +220,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -230,7 +230,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -242,7 +242,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -252,7 +252,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -262,7 +262,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -272,7 +272,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FileContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -282,7 +282,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -292,7 +292,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.FolderContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -304,7 +304,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                     {
                         if (string.Compare(eaListField.ytPx1Z(), metadataSettings.ReferenceColumn, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
-                            SG0O7.Add(eaListField);
+                            systemMetadataFields.Add(eaListField);
                         }
                     }
                 }
@@ -330,7 +330,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
             {
                 // The match is made on the field object held in the list, not on its name. The
                 // same field object must be passed for this to return true.
-                if (SG0O7 != null && SG0O7.Contains(field))
+                if (systemMetadataFields != null && systemMetadataFields.Contains(field))
                 {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.λ(), a.y.Ѕ(), field.ytPx1Z());
                     return true;
