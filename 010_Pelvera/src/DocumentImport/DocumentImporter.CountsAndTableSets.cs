@@ -206,14 +206,14 @@ namespace DocumentImport
 		private void CreateDataTables()
 		{
 			KBiSCZ = new DataSet(Resources.ResourceStrings.cgs());
-			Q1G7D = new DataTable(Resources.ResourceStrings.cgt());
-			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
-			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgu(), typeof(bool), "", MappingType.Attribute));
-			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgv(), typeof(bool), "", MappingType.Attribute));
-			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.awk(), typeof(bool), "", MappingType.Attribute));
-			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgw(), typeof(bool), "", MappingType.Attribute));
-			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgx(), typeof(string), "", MappingType.Attribute));
-			Q1G7D.Columns.Add(new DataColumn(Resources.ResourceStrings.cgy(), typeof(string), "", MappingType.Attribute));
+			libraryTable = new DataTable(Resources.ResourceStrings.cgt());
+			libraryTable.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
+			libraryTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cgu(), typeof(bool), "", MappingType.Attribute));
+			libraryTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cgv(), typeof(bool), "", MappingType.Attribute));
+			libraryTable.Columns.Add(new DataColumn(Resources.ResourceStrings.awk(), typeof(bool), "", MappingType.Attribute));
+			libraryTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cgw(), typeof(bool), "", MappingType.Attribute));
+			libraryTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cgx(), typeof(string), "", MappingType.Attribute));
+			libraryTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cgy(), typeof(string), "", MappingType.Attribute));
 			uGStPZ = new DataTable(Resources.ResourceStrings.cgz());
 			// The parent key column is Hidden because nesting already places the row under its
 			// parent in the XML.
@@ -227,18 +227,18 @@ namespace DocumentImport
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.avu(), typeof(string), "", MappingType.Attribute));
 			lOsF0Z.Columns.Add(new DataColumn(Resources.ResourceStrings.chc(), typeof(bool), "", MappingType.Attribute));
 
-			KBiSCZ.Tables.Add(Q1G7D);
+			KBiSCZ.Tables.Add(libraryTable);
 			KBiSCZ.Tables.Add(uGStPZ);
 			KBiSCZ.Tables.Add(lOsF0Z);
 
 			// The primary key is what lets AddLibraryEntry look a library up with Rows.Find.
-			Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[Resources.ResourceStrings.avu()] };
+			libraryTable.PrimaryKey = new DataColumn[] { libraryTable.Columns[Resources.ResourceStrings.avu()] };
 			// With constraints on, a foreign key is created, so a child row must name a parent key
 			// that already exists. That is why the parent row is added first. Nested makes
 			// WriteXml put child rows inside their parent element.
-			DataRelation dr1 = new DataRelation(Resources.ResourceStrings.chd(), Q1G7D.Columns[Resources.ResourceStrings.avu()], uGStPZ.Columns[Resources.ResourceStrings.cha()], true);
+			DataRelation dr1 = new DataRelation(Resources.ResourceStrings.chd(), libraryTable.Columns[Resources.ResourceStrings.avu()], uGStPZ.Columns[Resources.ResourceStrings.cha()], true);
 			dr1.Nested = true;
-			DataRelation dr2 = new DataRelation(Resources.ResourceStrings.che(), Q1G7D.Columns[Resources.ResourceStrings.avu()], lOsF0Z.Columns[Resources.ResourceStrings.cha()], true);
+			DataRelation dr2 = new DataRelation(Resources.ResourceStrings.che(), libraryTable.Columns[Resources.ResourceStrings.avu()], lOsF0Z.Columns[Resources.ResourceStrings.cha()], true);
 			dr2.Nested = true;
 			KBiSCZ.Relations.Add(dr1);
 			KBiSCZ.Relations.Add(dr2);
@@ -341,10 +341,10 @@ namespace DocumentImport
 			{
 				// A library that is already in the table is skipped whole, so repeated calls for
 				// the same library add no duplicate rows.
-				DataRow existingRow = Q1G7D.Rows.Find(library.deu);
+				DataRow existingRow = libraryTable.Rows.Find(library.deu);
                 if (existingRow == null)
                 {
-                    Q1G7D.Rows.Add(library.deu, library.Fs2nrZ, library.qCZj4Z, library.des, library.mocWeZ, ColumnRegistry.dby, ColumnRegistry.dbz);
+                    libraryTable.Rows.Add(library.deu, library.Fs2nrZ, library.qCZj4Z, library.des, library.mocWeZ, ColumnRegistry.dby, ColumnRegistry.dbz);
 
                     foreach (DataColumn column in ColumnRegistry.dbv.Keys)
                     {
@@ -382,7 +382,7 @@ namespace DocumentImport
                     }
 
                     // Accepting changes marks all new rows as unchanged.
-                    Q1G7D.AcceptChanges();
+                    libraryTable.AcceptChanges();
                     uGStPZ.AcceptChanges();
                     lOsF0Z.AcceptChanges();
 
@@ -669,26 +669,26 @@ namespace DocumentImport
 			ep.Columns.Add(new DataColumn(Resources.ResourceStrings.cfn(), typeof(string), "", MappingType.Attribute));
 			ep.Columns.Add(new DataColumn(Resources.ResourceStrings.cfo(), typeof(MoveProcessResult), "", MappingType.Attribute));			
 						
-			S7Jev = new DataTable(Resources.ResourceStrings.cfp());
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.aqh(), typeof(string), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.biy(), typeof(string), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.biz(), typeof(string), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfq(), typeof(string), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfr(), typeof(double), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfs(), typeof(double), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cft(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfu(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfv(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfw(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfx(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfy(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cfz(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cga(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cgb(), typeof(int), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.aqm(), typeof(string), "", MappingType.Attribute));
-			S7Jev.Columns.Add(new DataColumn(Resources.ResourceStrings.cgc(), typeof(int), "", MappingType.Attribute));
+			trackTable = new DataTable(Resources.ResourceStrings.cfp());
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.aqh(), typeof(string), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.biy(), typeof(string), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.biz(), typeof(string), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfq(), typeof(string), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfr(), typeof(double), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfs(), typeof(double), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cft(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfu(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfv(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfw(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfx(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfy(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cfz(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cga(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cgb(), typeof(int), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.aqm(), typeof(string), "", MappingType.Attribute));
+			trackTable.Columns.Add(new DataColumn(Resources.ResourceStrings.cgc(), typeof(int), "", MappingType.Attribute));
 			eo.Tables.Add(ep);
-			eo.Tables.Add(S7Jev);
+			eo.Tables.Add(trackTable);
 		}
 
 		private void UpsertSummaryRow()
@@ -734,9 +734,9 @@ namespace DocumentImport
 				// consecutive run of a library.
 				if (ZKG82Z == null || string.Compare(libraryName, et, true) != 0)
 				{
-					// Seventeen values in the same order as the seventeen columns of S7Jev. A
+					// Seventeen values in the same order as the seventeen columns of trackTable. A
 					// mismatch fails the add and is logged below.
-					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo);
+					ZKG82Z = trackTable.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo);
 					TBRI1Z = XPmaEZ;
 					et = libraryName;
 				}
@@ -745,7 +745,7 @@ namespace DocumentImport
                     ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo};
 				}
 
-				S7Jev.AcceptChanges();
+				trackTable.AcceptChanges();
 
 				XmlTextWriter writer = null;
 				try

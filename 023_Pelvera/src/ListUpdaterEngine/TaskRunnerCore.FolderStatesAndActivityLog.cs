@@ -732,8 +732,8 @@ namespace ListUpdaterEngine
             this.iy.Dispose();
             this.iy = null;
             this.ZKG82Z = null;
-            this.S7Jev.Dispose();
-            this.S7Jev = null;
+            this.trackTable.Dispose();
+            this.trackTable = null;
             // jb, the export result returned by baz, is disposed here, so baz returns null after
             // this call.
             this.jb.Dispose();
@@ -1154,7 +1154,7 @@ namespace ListUpdaterEngine
             KBiSCZ = new LibrarySettings();
             this.je = KBiSCZ.ExportLibraryPair;
 
-            Q1G7D = KBiSCZ.Library;
+            libraryTable = KBiSCZ.Library;
             UwP4Y = KBiSCZ.AssociatedField;
             lOsF0Z = KBiSCZ.ContentType;
             this.jf = KBiSCZ.LibraryColumn;

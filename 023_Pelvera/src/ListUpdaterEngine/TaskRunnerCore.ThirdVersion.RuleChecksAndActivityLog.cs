@@ -444,8 +444,8 @@ namespace ListUpdaterEngine
             gl = null;
 
             ZKG82Z = null;
-            S7Jev.Dispose();
-            S7Jev = null;
+            trackTable.Dispose();
+            trackTable = null;
 
             go.Dispose();
             go = null;
@@ -855,7 +855,7 @@ namespace ListUpdaterEngine
             KBiSCZ = new Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings();
 
             gt = KBiSCZ.ExportLibraryPair;
-            Q1G7D = KBiSCZ.Library;
+            libraryTable = KBiSCZ.Library;
             UwP4Y = KBiSCZ.AssociatedField;
             lOsF0Z = KBiSCZ.ContentType;
             gu = KBiSCZ.LibraryColumn;
@@ -1003,11 +1003,11 @@ namespace ListUpdaterEngine
             {
                 // The lookup goes by primary key, the library name, so each library is added only
                 // once.
-                librowItem = Q1G7D.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
+                librowItem = libraryTable.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
 
                 if (librowItem == null)
                 {
-                    librowItem = Q1G7D.AddLibraryRow(e.__na125081a0ea7a5c88b26f709(), e.__n9adad7cd7c18e76640cc5020(),
+                    librowItem = libraryTable.AddLibraryRow(e.__na125081a0ea7a5c88b26f709(), e.__n9adad7cd7c18e76640cc5020(),
                         e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
 
                     bool isfirstItem = true;
@@ -1037,7 +1037,7 @@ namespace ListUpdaterEngine
             {
                 // Changes are accepted even when adding failed part way, so partly added rows stay
                 // in the settings.
-                Q1G7D.AcceptChanges();
+                libraryTable.AcceptChanges();
                 lOsF0Z.AcceptChanges();
                 librowItem = null;
             }

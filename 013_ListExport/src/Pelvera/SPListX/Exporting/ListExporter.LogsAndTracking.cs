@@ -322,19 +322,19 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         private void CreateLogDataSet()
         {
-            // This builds one parent table, Q1G7D, keyed by the list identifier, with four child
+            // This builds one parent table, libraryTable, keyed by the list identifier, with four child
             // tables linked to it through nested relations.
             KBiSCZ = new DataSet(bg.ajb());
-            Q1G7D = new DataTable(bg.ψ());
-            Q1G7D.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajc(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajd(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.aje(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajf(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajg(), typeof(string), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajh(), typeof(string), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.aji(), typeof(int), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajj(), typeof(bool), "", MappingType.Attribute));
+            libraryTable = new DataTable(bg.ψ());
+            libraryTable.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajc(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajd(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.aje(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajf(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajg(), typeof(string), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajh(), typeof(string), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.aji(), typeof(int), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajj(), typeof(bool), "", MappingType.Attribute));
             kj = new DataTable(bg.ajk());
             // The link column is Hidden, so it is not written as an attribute; the nesting in the
             // XML carries the link instead.
@@ -360,27 +360,27 @@ namespace Pelvera.SPListX.Exporting
             kk.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
-            KBiSCZ.Tables.Add(Q1G7D);
+            KBiSCZ.Tables.Add(libraryTable);
             KBiSCZ.Tables.Add(uGStPZ);
             KBiSCZ.Tables.Add(lOsF0Z);
             KBiSCZ.Tables.Add(kj);
             KBiSCZ.Tables.Add(kk);
             // The primary key is what lets AddListColumnInformation find an existing list row with
             // Rows.Find.
-            Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[bg.aan()] };
+            libraryTable.PrimaryKey = new DataColumn[] { libraryTable.Columns[bg.aan()] };
             // Passing true creates a foreign-key constraint, so a child row whose link value has
-            // no parent row in Q1G7D is rejected. Nested makes the child rows appear inside their
+            // no parent row in libraryTable is rejected. Nested makes the child rows appear inside their
             // parent element in the XML.
-            DataRelation relation = new DataRelation(bg.ajs(), Q1G7D.Columns[bg.aan()], uGStPZ.Columns[bg.ajl()], true);
+            DataRelation relation = new DataRelation(bg.ajs(), libraryTable.Columns[bg.aan()], uGStPZ.Columns[bg.ajl()], true);
             relation.Nested = true;
 
-            DataRelation relation1 = new DataRelation(bg.ajt(), Q1G7D.Columns[bg.aan()], lOsF0Z.Columns[bg.ajl()], true);
+            DataRelation relation1 = new DataRelation(bg.ajt(), libraryTable.Columns[bg.aan()], lOsF0Z.Columns[bg.ajl()], true);
             relation1.Nested = true;
 
-            DataRelation relation2 = new DataRelation(bg.aju(), Q1G7D.Columns[bg.aan()], kj.Columns[bg.ajl()], true);
+            DataRelation relation2 = new DataRelation(bg.aju(), libraryTable.Columns[bg.aan()], kj.Columns[bg.ajl()], true);
             relation2.Nested = true;
 
-            DataRelation relation3 = new DataRelation(bg.ajv(), Q1G7D.Columns[bg.aan()], kk.Columns[bg.ajl()], true);
+            DataRelation relation3 = new DataRelation(bg.ajv(), libraryTable.Columns[bg.aan()], kk.Columns[bg.ajl()], true);
             relation3.Nested = true;
 
             KBiSCZ.Relations.Add(relation);
@@ -399,13 +399,13 @@ namespace Pelvera.SPListX.Exporting
             // the parent row's values.
             try
             {
-                DataRow listRow = Q1G7D.Rows.Find(listViewFormatted.__na125081a0ea7a5c88b26f709());
+                DataRow listRow = libraryTable.Rows.Find(listViewFormatted.__na125081a0ea7a5c88b26f709());
                 if (listRow == null)
                 {
 
-                    // The values are positional and must match the column order of Q1G7D defined
+                    // The values are positional and must match the column order of libraryTable defined
                     // in CreateLogDataSet.
-                    Q1G7D.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
+                    libraryTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
                     if (!hw.Metadata.ExportMetadataColumns.Equals(ExportMetadataColumnsOptions.DontExport))
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 format = null;
@@ -464,7 +464,7 @@ namespace Pelvera.SPListX.Exporting
 
                     }
                     // AcceptChanges marks all rows as unchanged after each list is added.
-                    Q1G7D.AcceptChanges();
+                    libraryTable.AcceptChanges();
                     uGStPZ.AcceptChanges();
                     lOsF0Z.AcceptChanges();
                     kj.AcceptChanges();
@@ -476,7 +476,7 @@ namespace Pelvera.SPListX.Exporting
                     // The array has seven values, so only the first seven columns are overwritten
                     // and the remaining columns keep their values.
                     listRow.ItemArray = new object[] { listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq };
-                    Q1G7D.AcceptChanges();
+                    libraryTable.AcceptChanges();
                     listRow = null;
                 }
             }
@@ -522,7 +522,7 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         private void CreateTrackDataSet()
         {
-            // The track dataset holds two tables: kf for the export options and S7Jev for one row
+            // The track dataset holds two tables: kf for the export options and trackTable for one row
             // per tracked list.
             ke = new DataSet(bg.ahn());
             kf = new DataTable(bg.aho());
@@ -531,36 +531,36 @@ namespace Pelvera.SPListX.Exporting
             kf.Columns.Add(new DataColumn(bg.ahr(), typeof(string), "", MappingType.Attribute));
             kf.Columns.Add(new DataColumn(bg.ahs(), typeof(string), "", MappingType.Attribute));
             kf.Columns.Add(new DataColumn(bg.aht(), typeof(string), "", MappingType.Attribute));
-            S7Jev = new DataTable(bg.ahu());
-            S7Jev.Columns.Add(new DataColumn(bg.ahv(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahw(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahx(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahy(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahz(), typeof(string), "", MappingType.Attribute));
+            trackTable = new DataTable(bg.ahu());
+            trackTable.Columns.Add(new DataColumn(bg.ahv(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahw(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahx(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahy(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahz(), typeof(string), "", MappingType.Attribute));
             // This column holds a list object, so it is mapped as an element rather than an
             // attribute.
-            S7Jev.Columns.Add(new DataColumn(bg.aia(), typeof(List<ListViewInformation>), "", MappingType.Element));
-            S7Jev.Columns.Add(new DataColumn(bg.aib(), typeof(double), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aic(), typeof(double), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aid(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aie(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aif(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aig(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aih(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aii(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aij(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aik(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ail(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aim(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ain(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aio(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aiq(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.air(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ais(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aia(), typeof(List<ListViewInformation>), "", MappingType.Element));
+            trackTable.Columns.Add(new DataColumn(bg.aib(), typeof(double), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aic(), typeof(double), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aid(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aie(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aif(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aig(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aih(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aii(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aij(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aik(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ail(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aim(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ain(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aio(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aiq(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.air(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ais(), typeof(string), "", MappingType.Attribute));
 
             ke.Tables.Add(kf);
-            ke.Tables.Add(S7Jev);
+            ke.Tables.Add(trackTable);
         }
 
         /// <summary>
@@ -610,9 +610,9 @@ namespace Pelvera.SPListX.Exporting
                 // TBRI1Z, ignoring case; repeat saves for the same site overwrite that row.
                 if (ZKG82Z == null || string.Compare(tempSite, TBRI1Z, true) != 0)
                 {
-                    // The values are positional against the S7Jev columns, so their order must
+                    // The values are positional against the trackTable columns, so their order must
                     // follow CreateTrackDataSet.
-                    ZKG82Z = S7Jev.Rows.Add(kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                    ZKG82Z = trackTable.Rows.Add(kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
@@ -622,7 +622,7 @@ namespace Pelvera.SPListX.Exporting
                     ZKG82Z.ItemArray = new object[] { kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky};
                 }
-                S7Jev.AcceptChanges();
+                trackTable.AcceptChanges();
                 ke.AcceptChanges();
                 // The whole dataset is rewritten on every save, so the file always reflects the
                 // latest state of every row.

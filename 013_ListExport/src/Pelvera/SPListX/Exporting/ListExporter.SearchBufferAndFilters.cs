@@ -55,7 +55,7 @@ namespace Pelvera.SPListX.Exporting
                     // The column order of this array must match the columns of the tracking table
                     // exactly; adding or moving a field here without changing the table schema
                     // makes Rows.Add throw, and the catch below would hide it.
-                    ZKG82Z = S7Jev.Rows.Add(new object[]{dv, LoggedObjectPath.ToLower(), dz,
+                    ZKG82Z = trackTable.Rows.Add(new object[]{dv, LoggedObjectPath.ToLower(), dz,
                         stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb, fc, fd,
                         NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,ResultRemarks,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
@@ -74,7 +74,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 // Accepting changes on both the table and its data set before writing means the
                 // XML holds only current values, with no row-state or before-image entries.
-                S7Jev.AcceptChanges();
+                trackTable.AcceptChanges();
                 di.AcceptChanges();
 
                 #region FileMode.Append work around
