@@ -245,9 +245,9 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                if (!errorNotes.ToString().Contains(ExportRootPath))
                 {
-                    z9OHQ.AppendFormat(ExportStrings.bvd(), ExportRootPath, Environment.NewLine);
+                    errorNotes.AppendFormat(ExportStrings.bvd(), ExportRootPath, Environment.NewLine);
                 }
                 MetadataFileWriter.ButXn(fieldValue, false);
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bve(), ex.Message);
@@ -297,17 +297,17 @@ namespace ListExport
                 if (!string.IsNullOrEmpty(errorMessage))
                 {
                     result = columnValue;
-                    if (!z9OHQ.ToString().Contains(ExportRootPath))
+                    if (!errorNotes.ToString().Contains(ExportRootPath))
                     {
-                        z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, errorMessage.TrimEnd(new char[] { '.' }), Environment.NewLine);
+                        errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, errorMessage.TrimEnd(new char[] { '.' }), Environment.NewLine);
                     }
                 }
             }
             catch (Exception ex)
             {
-                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                if (!errorNotes.ToString().Contains(ExportRootPath))
                 {
-                    z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
+                    errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
                 }
                 result = columnValue;
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bux(), ex.Message);
@@ -383,9 +383,9 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                if (!errorNotes.ToString().Contains(ExportRootPath))
                 {
-                    z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
+                    errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
                 }
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bus(), ex.Message);
             }
@@ -426,9 +426,9 @@ namespace ListExport
                 }
                 if (!string.IsNullOrEmpty(errorMessage))
                 {
-                    if (!z9OHQ.ToString().Contains(ExportRootPath))
+                    if (!errorNotes.ToString().Contains(ExportRootPath))
                     {
-                        z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, errorMessage, Environment.NewLine);
+                        errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, errorMessage, Environment.NewLine);
                     }
                 }
                 if (!string.IsNullOrEmpty(errorMessage))
@@ -438,9 +438,9 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                if (!errorNotes.ToString().Contains(ExportRootPath))
                 {
-                    z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
+                    errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
                 }
                 dataFormat = perColumn;
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.buj(), ex.Message);
@@ -468,9 +468,9 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                if (!errorNotes.ToString().Contains(ExportRootPath))
                 {
-                    z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
+                    errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
                 }
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.buh(), ex.Message);
             }
@@ -551,27 +551,27 @@ namespace ListExport
                                     }
                                     if (string.IsNullOrEmpty(fieldvalue))
                                     {
-                                        if (!z9OHQ.ToString().Contains(ExportRootPath))
+                                        if (!errorNotes.ToString().Contains(ExportRootPath))
                                         {
-                                            z9OHQ.AppendFormat(ExportStrings.bud(), cl, ExportRootPath, cm, Environment.NewLine);
+                                            errorNotes.AppendFormat(ExportStrings.bud(), cl, ExportRootPath, cm, Environment.NewLine);
                                         }
                                         dataFormat = perColumn;
                                     }
                                 }
                                 else
                                 {
-                                    if (!z9OHQ.ToString().Contains(ExportRootPath))
+                                    if (!errorNotes.ToString().Contains(ExportRootPath))
                                     {
-                                        z9OHQ.AppendFormat(ExportStrings.bud(), cl, ExportRootPath, cm, Environment.NewLine);
+                                        errorNotes.AppendFormat(ExportStrings.bud(), cl, ExportRootPath, cm, Environment.NewLine);
                                     }
                                     dataFormat = perColumn;
                                 }
                             }
                             else
                             {
-                                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                                if (!errorNotes.ToString().Contains(ExportRootPath))
                                 {
-                                    z9OHQ.AppendFormat(ExportStrings.bud(), cl, ExportRootPath, cm, Environment.NewLine);
+                                    errorNotes.AppendFormat(ExportStrings.bud(), cl, ExportRootPath, cm, Environment.NewLine);
                                 }
                                 dataFormat = perColumn;
                             }
@@ -582,18 +582,18 @@ namespace ListExport
                 else
                 {
                     dataFormat = perColumn;
-                    if (!z9OHQ.ToString().Contains(ExportRootPath) && ExportLicense.__nb6820a6e474150e3f1e1ae2f().Contains(ExportStrings.bue()))
+                    if (!errorNotes.ToString().Contains(ExportRootPath) && ExportLicense.__nb6820a6e474150e3f1e1ae2f().Contains(ExportStrings.bue()))
                     {
-                        z9OHQ.AppendFormat(ExportStrings.buf(), cl, ExportRootPath, cm, Environment.NewLine);
+                        errorNotes.AppendFormat(ExportStrings.buf(), cl, ExportRootPath, cm, Environment.NewLine);
                     }
                 }
 
             }
             catch (Exception ex)
             {
-                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                if (!errorNotes.ToString().Contains(ExportRootPath))
                 {
-                    z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
+                    errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
                 }
                 dataFormat = perColumn;
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bug(), ex.Message);
@@ -630,17 +630,17 @@ namespace ListExport
                 }
                 else
                 {
-                    if (!z9OHQ.ToString().Contains(ExportRootPath))
+                    if (!errorNotes.ToString().Contains(ExportRootPath))
                     {
-                        z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, errorMessage.Trim(new char[]{'.'}), Environment.NewLine);
+                        errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, errorMessage.Trim(new char[]{'.'}), Environment.NewLine);
                     }
                 }
             }
             catch (Exception ex)
             {
-                if (!z9OHQ.ToString().Contains(ExportRootPath))
+                if (!errorNotes.ToString().Contains(ExportRootPath))
                 {
-                    z9OHQ.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
+                    errorNotes.AppendFormat(ExportStrings.btm(), cl, ExportRootPath, cm, ex.Message, Environment.NewLine);
                 }
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.btx(), ex.Message);
             }

@@ -75,7 +75,7 @@ namespace ListExport
 		}
 		/// <summary>
 		/// Swaps lookup tokens in e for values from the field mapping keyed by h. On any failure
-		/// the raw key h is returned instead of a partial result. Each problem is noted in z9OHQ at
+		/// the raw key h is returned instead of a partial result. Each problem is noted in errorNotes at
 		/// most once per ExportRootPath, since every note is guarded by a Contains check on the
 		/// text already written.
 		/// </summary>
@@ -105,9 +105,9 @@ namespace ListExport
 					}
 					else
 					{
-						if (!this.z9OHQ.ToString().Contains(this.ExportRootPath))
+						if (!this.errorNotes.ToString().Contains(this.ExportRootPath))
 						{
-							this.z9OHQ.AppendFormat(a.ExportStrings.btm(), new object[]
+							this.errorNotes.AppendFormat(a.ExportStrings.btm(), new object[]
 							{
 								this.cl,
 								this.ExportRootPath,
@@ -133,9 +133,9 @@ namespace ListExport
 					{
 						// This note and the one in the next block pass the same message argument.
 						// They can only be told apart by the token that was present.
-						if (!this.z9OHQ.ToString().Contains(this.ExportRootPath))
+						if (!this.errorNotes.ToString().Contains(this.ExportRootPath))
 						{
-							this.z9OHQ.AppendFormat(a.ExportStrings.btm(), new object[]
+							this.errorNotes.AppendFormat(a.ExportStrings.btm(), new object[]
 							{
 								this.cl,
 								this.ExportRootPath,
@@ -156,9 +156,9 @@ namespace ListExport
 					}
 					else
 					{
-						if (!this.z9OHQ.ToString().Contains(this.ExportRootPath))
+						if (!this.errorNotes.ToString().Contains(this.ExportRootPath))
 						{
-							this.z9OHQ.AppendFormat(a.ExportStrings.btm(), new object[]
+							this.errorNotes.AppendFormat(a.ExportStrings.btm(), new object[]
 							{
 								this.cl,
 								this.ExportRootPath,
@@ -174,9 +174,9 @@ namespace ListExport
 				// gets the unresolved key h.
 				if (!string.IsNullOrEmpty(result))
 				{
-					if (!this.z9OHQ.ToString().Contains(this.ExportRootPath))
+					if (!this.errorNotes.ToString().Contains(this.ExportRootPath))
 					{
-						this.z9OHQ.AppendFormat(a.ExportStrings.btm(), new object[]
+						this.errorNotes.AppendFormat(a.ExportStrings.btm(), new object[]
 						{
 							this.cl,
 							this.ExportRootPath,
@@ -190,9 +190,9 @@ namespace ListExport
 			}
 			catch (Exception ex)
 			{
-				if (!this.z9OHQ.ToString().Contains(this.ExportRootPath))
+				if (!this.errorNotes.ToString().Contains(this.ExportRootPath))
 				{
-					this.z9OHQ.AppendFormat(a.ExportStrings.btm(), new object[]
+					this.errorNotes.AppendFormat(a.ExportStrings.btm(), new object[]
 					{
 						this.cl,
 						this.ExportRootPath,

@@ -639,7 +639,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			try
 			{
-				z9OHQ = new StringBuilder();
+				errorNotes = new StringBuilder();
 				if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
 				{
 					MetadataFileWriter.SetValue(id, jh);
@@ -753,9 +753,9 @@ namespace Pelvera.SPListX.Exporting
 							MetadataFileWriter.D9k1V();
 							ResultNumber = 1;
 							lw++;
-							if (!string.IsNullOrEmpty(z9OHQ.ToString()))
+							if (!string.IsNullOrEmpty(errorNotes.ToString()))
 							{
-								ResultRemarks = z9OHQ.ToString().TrimStart('.');
+								ResultRemarks = errorNotes.ToString().TrimStart('.');
 							}
 							// The success status is set only when messages exist, physical files
 							// are off, or the source is not a library. A library file export with

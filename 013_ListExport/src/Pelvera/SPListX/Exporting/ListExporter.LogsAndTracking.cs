@@ -67,13 +67,13 @@ namespace Pelvera.SPListX.Exporting
                         sLX8l();
                     }
                     // The track row is saved with an Incomplete result and a temporary ResultRemarks
-                    // value. ResultRemarks is then cleared and z9OHQ replaced, so the next list starts
+                    // value. ResultRemarks is then cleared and errorNotes replaced, so the next list starts
                     // with an empty error and buffer.
                     mh = ExportResult.Incomplete;
                     ResultRemarks = bg.akc();
                     SaveTrackFile();
                     ResultRemarks = string.Empty;
-                    z9OHQ = new StringBuilder();
+                    errorNotes = new StringBuilder();
                 }
             }
             catch (Exception ex)
