@@ -64,36 +64,36 @@ namespace DocumentImport {
             {
                 if (batchMode == Resources.ResourceStrings.ayu())
                 {
-                    if (ooBIY != null)
+                    if (ImportedMetadataTable != null)
                     {
-                        EAyJs = FindMetadataRows(KSsPu);
+                        EAyJs = FindMetadataRows(ObjectUrl);
                     }
                 }
                 else if (batchMode == Resources.ResourceStrings.azn())
                 {
-                    if (ooBIY != null)
+                    if (ImportedMetadataTable != null)
                     {
                         if (IsBatchFileCurrent)
                         {
                             // When the batch file is current, its first row is used directly and
                             // no search is made.
-                            EAyJs = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
+                            EAyJs = new global::System.Data.DataRow[] {ImportedMetadataTable.Rows[0]};
                         }
                         else
                         {
-                            EAyJs = FindMetadataRows(KSsPu);
+                            EAyJs = FindMetadataRows(ObjectUrl);
                         }
                     }
                 }
                 else if (batchMode == Resources.ResourceStrings.ª())
                 {
-                    // Unlike the other modes, this one does not test ooBIY for null first, so it
+                    // Unlike the other modes, this one does not test ImportedMetadataTable for null first, so it
                     // needs a loaded table with at least one row.
-                    EAyJs = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
+                    EAyJs = new global::System.Data.DataRow[] {ImportedMetadataTable.Rows[0]};
                 }
             }
             // Only the first matching row is used. Extra matches for the same path are ignored.
-            if (ooBIY != null && EAyJs != null && EAyJs.Length > 0)
+            if (ImportedMetadataTable != null && EAyJs != null && EAyJs.Length > 0)
             {
                 metadataRow = EAyJs[0];
             }
@@ -122,7 +122,7 @@ namespace DocumentImport {
                     case Pelvera.DocKIT.Controls.NameOptions.Formula:
                         // A failed formula leaves its message in formulaError, which is not read
                         // again in this method, so the name may come back empty.
-                        mappedName = ProcessTable(Resources.ResourceStrings.com(), metadataRow, KSsPu, false, out formulaError);
+                        mappedName = ProcessTable(Resources.ResourceStrings.com(), metadataRow, ObjectUrl, false, out formulaError);
                         break;
                     case Pelvera.DocKIT.Controls.NameOptions.OriginalName:
                         mappedName = itemName;
@@ -151,8 +151,8 @@ namespace DocumentImport {
             fa = folderItem.DisplayUrl;
             // The log fields are reset here for each folder, so values from the previous item do
             // not leak into this row.
-            bWxRE = 0;
-            xmw2z = "";
+            ResultNumber = 0;
+            ResultRemarks = "";
             fb = "";
             fd = Resources.ResourceStrings.ati();
             fe = Resources.ResourceStrings.ati();
@@ -192,11 +192,11 @@ namespace DocumentImport {
                             else
                             {
                                 targetFolderPath = targetPath;
-                                bWxRE = -1;
+                                ResultNumber = -1;
                                 fb = Resources.ResourceStrings.bxi();
                             }
                             // The record is saved whether the remote call succeeded or not.
-                            SaveRecord(folderItem.DisplayUrl, KSsPu, fc, ei);
+                            SaveRecord(folderItem.DisplayUrl, ObjectUrl, fc, ei);
                         }
                         else
                         {
@@ -232,7 +232,7 @@ namespace DocumentImport {
                                         relativeUrl = locatedItem.__nd8854e557838932bfe799d76().RelativeUrl;
                                     }
                                     // relativeUrl stays empty when the locator finds nothing.
-                                    result = folderItem.UpdateItem(fo4tZ, relativeUrl);
+                                    result = folderItem.UpdateItem(libraryIdentity, relativeUrl);
                                 }
                                 catch (global::System.Exception updateEx)
                                 {
@@ -248,7 +248,7 @@ namespace DocumentImport {
                             // cCiCT is set when the folder was either updated or locked, and is
                             // used outside this method.
                             cCiCT = (isUpdated || isLocked);
-                            SaveRecord(folderItem.DisplayUrl, KSsPu, fc, ei);
+                            SaveRecord(folderItem.DisplayUrl, ObjectUrl, fc, ei);
                         }
                     }
                     else
@@ -277,7 +277,7 @@ namespace DocumentImport {
                         // Status codes seen in this method: 1 is success, -1 is a folder failure,
                         // -11 a file failure, -12 a subfolder failure and -800 a version-info
                         // failure.
-                        bWxRE = 1;
+                        ResultNumber = 1;
                         if (isRemote)
                         {
                             if (isLocked)
@@ -369,7 +369,7 @@ namespace DocumentImport {
                                         }
                                         if (errorText != string.Empty)
                                         {
-                                            xmw2z = CombinePath(errorText, xmw2z);
+                                            ResultRemarks = CombinePath(errorText, ResultRemarks);
                                         }
                                     }
                                 }
@@ -389,7 +389,7 @@ namespace DocumentImport {
                             }
                             else
                             {
-                                xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cot(), credential.UserName, Resources.ResourceStrings.cou()));
+                                ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cot(), credential.UserName, Resources.ResourceStrings.cou()));
                             }
                         }
                         // Folder metadata is applied on every successful path, even when the
@@ -398,11 +398,11 @@ namespace DocumentImport {
                     }
                     else if (!isRemote)
                     {
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         fb = Resources.ResourceStrings.cov();
                         if (errorText != string.Empty)
                         {
-                            xmw2z = CombinePath(errorText, xmw2z);
+                            ResultRemarks = CombinePath(errorText, ResultRemarks);
                         }
                     }
                     if (ubryP)
@@ -415,29 +415,29 @@ namespace DocumentImport {
                             UpsertSummaryRow();
                         }
                         WriteRowToCsv(dt, MetadataValidationMessage);
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cnd(), MetadataValidationMessage));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cnd(), MetadataValidationMessage));
                     }
                     if (cw)
                     {
                         // Adds a separator first when the message does not already end with the ϋ
                         // string.
-                        if (xmw2z != string.Empty && !xmw2z.EndsWith(Resources.ResourceStrings.ϋ()))
+                        if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(Resources.ResourceStrings.ϋ()))
                         {
-                            xmw2z += Resources.ResourceStrings.bxn();
+                            ResultRemarks += Resources.ResourceStrings.bxn();
                         }
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cne(), dq);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cne(), dq);
                     }
                     if (approvalStatusError != "")
                     {
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cow(), approvalStatusError));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cow(), approvalStatusError));
                     }
                     if (dr != "")
                     {
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cnf(), dr));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cnf(), dr));
                     }
                     if (ds != "")
                     {
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cng(), ds));
+                        ResultRemarks = CombinePath(ResultRemarks, string.Concat(Resources.ResourceStrings.cng(), ds));
                     }
                     WriteMainLogEntry();
                 }
@@ -470,7 +470,7 @@ namespace DocumentImport {
             }
             // The root path keeps the full share. Each child gets an even part, for example 0.5
             // split over 4 entries gives 0.125 each.
-            if (sourcePath != KSsPu)
+            if (sourcePath != ObjectUrl)
             {
                 long itemCount = 0L;
                 itemCount += ((files != null) ? global::System.Linq.Enumerable.LongCount<string>(files) : 0L);
@@ -509,7 +509,7 @@ namespace DocumentImport {
                             int dotIndex = fileName.LastIndexOf(Resources.ResourceStrings.bej());
                             extension = (dotIndex >= 0) ? fileName.Substring(dotIndex) : string.Empty;
                             fileName = (dotIndex >= 0) ? fileName.Substring(0, dotIndex) : fileName;
-                            if (ooBIY!=null && EAyJs!=null && EAyJs.Length > 0)
+                            if (ImportedMetadataTable!=null && EAyJs!=null && EAyJs.Length > 0)
                             {
                                 metadataRow = EAyJs[0];
                             }
@@ -617,9 +617,9 @@ namespace DocumentImport {
                             catch (global::System.Exception ex)
                             {
                                 result = false;
-                                bWxRE = -11;
+                                ResultNumber = -11;
                                 fb = Resources.ResourceStrings.cox();
-                                xmw2z = ex.Message;
+                                ResultRemarks = ex.Message;
                                 Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.coy(), ex.Message);
                             }
                             finally
@@ -699,7 +699,7 @@ namespace DocumentImport {
                             catch (global::System.Exception ex)
                             {
                                 result = false;
-                                bWxRE = -12;
+                                ResultNumber = -12;
                                 if (isRemote)
                                 {
                                     fb = Resources.ResourceStrings.cpa();
@@ -708,7 +708,7 @@ namespace DocumentImport {
                                 {
                                     fb = Resources.ResourceStrings.cov();
                                 }
-                                xmw2z = ex.Message;
+                                ResultRemarks = ex.Message;
                                 Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.bsu(), ex.Message);
                             }
                             finally
@@ -749,7 +749,7 @@ namespace DocumentImport {
                     // passed to Rename.
                     if (folderName.Contains(Resources.ResourceStrings.Ρ()))
                     {
-                        xmw2z = CombinePath(string.Concat(Resources.ResourceStrings.cog(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.coh()), xmw2z);
+                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.cog(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.coh()), ResultRemarks);
                     }
                     else
                     {
@@ -782,7 +782,7 @@ namespace DocumentImport {
                     fb = string.Concat(Resources.ResourceStrings.coj(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
                     if (errorText != string.Empty)
                     {
-                        xmw2z = CombinePath(xmw2z, errorText);
+                        ResultRemarks = CombinePath(ResultRemarks, errorText);
                     }
                 }
             }
@@ -805,7 +805,7 @@ namespace DocumentImport {
                     // renamed.
                     if (folderName.Contains(Resources.ResourceStrings.Ρ()))
                     {
-                        xmw2z = CombinePath(string.Concat(Resources.ResourceStrings.coc(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.cod()), xmw2z);
+                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.coc(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.cod()), ResultRemarks);
                     }
                     else
                     {
@@ -834,7 +834,7 @@ namespace DocumentImport {
                     fb = string.Concat(Resources.ResourceStrings.cof(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
                     if (errorText != string.Empty)
                     {
-                        xmw2z = CombinePath(xmw2z, errorText);
+                        ResultRemarks = CombinePath(ResultRemarks, errorText);
                     }
                 }
             }
@@ -867,10 +867,10 @@ namespace DocumentImport {
                 if (!result)
                 {
                     // Replaces the message field rather than adding to it.
-                    xmw2z = Resources.ResourceStrings.cob();
+                    ResultRemarks = Resources.ResourceStrings.cob();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -901,10 +901,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.coa();
+                    ResultRemarks = Resources.ResourceStrings.coa();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -948,10 +948,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cnz();
+                    ResultRemarks = Resources.ResourceStrings.cnz();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -992,10 +992,10 @@ namespace DocumentImport {
                 }
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cny();
+                    ResultRemarks = Resources.ResourceStrings.cny();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -1136,10 +1136,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cnp();
+                    ResultRemarks = Resources.ResourceStrings.cnp();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -1162,10 +1162,10 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    xmw2z = Resources.ResourceStrings.cnn();
+                    ResultRemarks = Resources.ResourceStrings.cnn();
                     if (errorText != string.Empty)
                     {
-                        xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cno(), errorText);
+                        ResultRemarks = string.Concat(ResultRemarks, Resources.ResourceStrings.cno(), errorText);
                     }
                 }
             }
@@ -1184,7 +1184,7 @@ namespace DocumentImport {
                 {
                     // Only when Fs2nrZ is set is the document reset and, if it is not checked out,
                     // prepared first.
-                    if (fo4tZ.Fs2nrZ)
+                    if (libraryIdentity.Fs2nrZ)
                     {
                         document.ResetStatus();
                         if (!document.IsCheckedOut)
@@ -1221,9 +1221,9 @@ namespace DocumentImport {
                     {
                         Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.ckx(), Resources.ResourceStrings.cmy(), new object[] { Resources.ResourceStrings.bfj(), ex3.Message });
                     }
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     fb = Resources.ResourceStrings.cni();
-                    xmw2z = errorText;
+                    ResultRemarks = errorText;
                 }
                 else
                 {
@@ -1242,7 +1242,7 @@ namespace DocumentImport {
                     }
                     // On success the message is cleared, so earlier notes for this item are
                     // dropped.
-                    xmw2z = "";
+                    ResultRemarks = "";
                     fb = Resources.ResourceStrings.cnm();
                 }
             }

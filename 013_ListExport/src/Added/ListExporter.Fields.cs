@@ -134,7 +134,7 @@ namespace ListExport
         private bool bom { get { return _abTask; } set { _abTask = value; } }
         private int bon;
         private int boo;
-        private int bWxRE;
+        private int ResultNumber;
         private Hashtable columntypecollection;
         /// <summary>The column values of the metadata row (_metaDataHashTable, set up by ExportMetadata) under the name the row steps fill and read them by.</summary>
         private Hashtable columnValues { get { return _metaDataHashTable; } set { _metaDataHashTable = value; } }
@@ -179,7 +179,7 @@ namespace ListExport
         private DateTime dx;
         private int dynamiccounttotal;
         private string dz;
-        private string E1WXf;
+        private string LoggedObjectPath;
         private string ea;
         private string ec;
         private bool ed;
@@ -261,7 +261,7 @@ namespace ListExport
         private bool itemUniqueRoleAssignment;
         private string itemUrl;
         private int currentStepPercent;
-        private string KSsPu;
+        private string ObjectUrl;
         private string lastappendcolumn;
         private DateTime lastExportDate;
         private DateTime lastProcessed;
@@ -372,7 +372,7 @@ namespace ListExport
         private string xmlfldrPath;
         private DataTable xmlGenTable;
         private DataTable xmlWsStructureTable;
-        private string xmw2z;
+        private string ResultRemarks;
         private bool YkOpB;
         private string ZLQ3L;
 
@@ -650,7 +650,7 @@ namespace ListExport
         private TaskSettings Settings { get { return _taskoptions; } set { _taskoptions = value; } }
         private App.Core.EventPublisher TaskRunnerEventSource;
         private string tempPath;
-        private DataTable XDP31;
+        private DataTable RuleConditionTable;
     }
 }
 

@@ -13,7 +13,7 @@ namespace ListExport
 	public partial class ListExporter : ExportJobBase, IMetadataTracker, ExportHostModel.IExportCallbacks
 	{
 		/// <summary>
-		/// Adds one typed column to XDP31 for each list column whose display name matches an export
+		/// Adds one typed column to RuleConditionTable for each list column whose display name matches an export
 		/// field. Date columns become DateTime, the two numeric kinds become double, and everything
 		/// else becomes string. A column already present, or one with the excluded internal name,
 		/// is skipped.
@@ -22,7 +22,7 @@ namespace ListExport
 		{
 			try
 			{
-				if (XDP31 != null)
+				if (RuleConditionTable != null)
 				{
 					foreach (FieldNameCollection field in this.he.FieldNameCollection)
 					{
@@ -38,23 +38,23 @@ namespace ListExport
 						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
-							if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.GetInternalName()))
+							if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.RuleConditionTable.Columns.Contains(column.GetInternalName()))
 							{
 								if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.Ү())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(DateTime)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(DateTime)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ҳ())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
 								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ReadText0382())
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
 								else
 								{
-									this.XDP31.Columns.Add(new DataColumn(column.GetInternalName(), typeof(string)));
+									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(string)));
 								}
 							}
 						}
@@ -64,7 +64,7 @@ namespace ListExport
 			catch (Exception ex)
 			{
 				// Any failure is only logged, and columns added before the failure remain.
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2112(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2112(), ex.Message);
 			}
 		}
 
@@ -347,7 +347,7 @@ namespace ListExport
 									{
 										this.umLokZ = false;
 										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
-										LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
+										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
 								}
@@ -379,7 +379,7 @@ namespace ListExport
 									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
-								LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ge);
 							}
 						}
 						// The filter is rebuilt from all rules after every rule, so the field
@@ -392,7 +392,7 @@ namespace ListExport
 			}
 			catch (Exception ex)
 			{
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), ex.Message);
 			}
 		}
 
@@ -671,7 +671,7 @@ namespace ListExport
 									{
 										this.umLokZ = false;
 										this.ge = this.ge + StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002();
-										LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
+										LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), StringTable.ReadText1992() + rule.SubRules.DisplayName + StringTable.ReadText2002());
 										break;
 									}
 								}
@@ -696,7 +696,7 @@ namespace ListExport
 									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
 									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
-								LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ge);
+								LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ge);
 							}
 						}
 						stringBuilder.Append(rule.InternalRule + StringTable.ж());
@@ -706,7 +706,7 @@ namespace ListExport
 			}
 			catch (Exception ex)
 			{
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), ex.Message);
 			}
 		}
 
@@ -860,7 +860,7 @@ namespace ListExport
 			catch (Exception ex)
 			{
 				flag = false;
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText1842(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText1842(), ex.Message);
 			}
 			return flag;
 		}
@@ -876,9 +876,9 @@ namespace ListExport
 				this.qFzLeZ.Delete();
 				this.qFzLeZ = null;
 			}
-			if (this.XDP31 != null)
+			if (this.RuleConditionTable != null)
 			{
-				this.XDP31.Rows.Clear();
+				this.RuleConditionTable.Rows.Clear();
 			}
 		}
 
@@ -897,9 +897,9 @@ namespace ListExport
 					this.qFzLeZ.Delete();
 					this.qFzLeZ = null;
 				}
-				if (this.XDP31 != null)
+				if (this.RuleConditionTable != null)
 				{
-					this.XDP31.Rows.Clear();
+					this.RuleConditionTable.Rows.Clear();
 				}
 				this.gc = this.fz.ToString();
 				if (this.gc.Contains(StringTable.ReadText1742()))
@@ -1005,7 +1005,7 @@ namespace ListExport
 			catch (Exception ex)
 			{
 				// Errors are only logged, so gc may hold partly replaced placeholders.
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1812(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1812(), ex.Message);
 			}
 		}
 
@@ -1024,9 +1024,9 @@ namespace ListExport
 					this.qFzLeZ.Delete();
 					this.qFzLeZ = null;
 				}
-				if (this.XDP31 != null)
+				if (this.RuleConditionTable != null)
 				{
-					this.XDP31.Rows.Clear();
+					this.RuleConditionTable.Rows.Clear();
 				}
 				this.gc = this.fz.ToString();
 				if (this.gc.Contains(StringTable.ReadText1642()))
@@ -1122,7 +1122,7 @@ namespace ListExport
 			}
 			catch (Exception ex)
 			{
-				LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1732(), ex.Message);
+				LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1732(), ex.Message);
 			}
 		}
 	}

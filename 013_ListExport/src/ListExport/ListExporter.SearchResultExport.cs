@@ -35,7 +35,7 @@ namespace ListExport
 
                     this.pv.mnq5sZ = this.pv.UnescapeValue(url);
                     this.pv.QHQfc = this.pv.mnq5sZ;
-                    this.pv.KSsPu = this.pv.mnq5sZ;
+                    this.pv.ObjectUrl = this.pv.mnq5sZ;
                     this.pv.YkOpB = false;
                     try
                     {
@@ -49,15 +49,15 @@ namespace ListExport
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
                         // the currentList and ppyWz left by the previous call are reused as they are.
-                        if (this.pv.JQZYnZ == string.Empty || (string.Compare(this.pv.JQZYnZ, this.pv.KSsPu, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.KSsPu.ToLower(), this.pv.JQZYnZ.ToLower() + StringTable.ReadText026())))
+                        if (this.pv.JQZYnZ == string.Empty || (string.Compare(this.pv.JQZYnZ, this.pv.ObjectUrl, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.ObjectUrl.ToLower(), this.pv.JQZYnZ.ToLower() + StringTable.ReadText026())))
                         {
 
                             this.pv.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
 
                             this.pv.dn = StringTable.ReadText027();
                             this.pv.dp = StringTable.ReadText028();
-                            this.pv.E1WXf = this.pv.KSsPu;
-                            this.pv.dq = this.pv.KSsPu;
+                            this.pv.LoggedObjectPath = this.pv.ObjectUrl;
+                            this.pv.dq = this.pv.ObjectUrl;
                             this.pv.ec = "";
                             this.pv.OOkLy = 1;
                             this.pv.dr = this.pv.hh;
@@ -80,17 +80,17 @@ namespace ListExport
                             {
                                 this.pv.currentList = null;
                                 this.pv.ppyWz = null;
-                                this.pv.bWxRE = -700;
+                                this.pv.ResultNumber = -700;
                                 this.pv.du = StringTable.ReadText029();
-                                this.pv.xmw2z = StringTable.ReadText030();
+                                this.pv.ResultRemarks = StringTable.ReadText030();
                                 this.pv.OOkLy = 0;
                                 this.pv.jt();
-                                this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
+                                this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
                                 this.pv.SaveSummaryRow();
                                 this.pv.YkOpB = true;
                                 this.pv.du = StringTable.ReadText031();
                                 this.pv.SaveDataSetFile();
-                                LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.KSsPu });
+                                LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.ObjectUrl });
                             }
                             else
                             {
@@ -112,14 +112,14 @@ namespace ListExport
                                     this.pv.fz = "";
                                     this.pv.eh = StringTable.ReadText017();
 
-                                    // Each branch below sets currentList, ppyWz and KSsPu from the
+                                    // Each branch below sets currentList, ppyWz and ObjectUrl from the
                                     // fetched object or from the list that owns it.
                                     if (objectType == RemoteObjectType.List)
                                     {
                                         this.pv.currentList = null;
                                         this.pv.currentList = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
                                         this.pv.ppyWz = this.pv.currentList.GetWeb();
-                                        this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
@@ -127,24 +127,24 @@ namespace ListExport
                                         __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
                                         this.pv.currentList = folderRecord.GetList();
                                         this.pv.ppyWz = this.pv.currentList.GetWeb();
-                                        this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
-                                        // This overwrites the value set just above, so KSsPu ends
+                                        this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                        // This overwrites the value set just above, so ObjectUrl ends
                                         // up as the folder's own value.
-                                        this.pv.KSsPu = folderRecord.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = folderRecord.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Item)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
                                         this.pv.currentList = itemInfo.GetList();
                                         this.pv.ppyWz = itemInfo.GetWeb();
-                                        this.pv.KSsPu = itemInfo.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
                                         this.pv.currentList = page.GetList();
                                         this.pv.ppyWz = this.pv.currentList.GetWeb();
-                                        this.pv.KSsPu = page.__na125081a0ea7a5c88b26f709();
+                                        this.pv.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
                                     }
                                 }
 
@@ -174,10 +174,10 @@ namespace ListExport
                                     if (suppressError == false)
                                     {
                                         this.pv.JQZYnZ = string.Empty;
-                                        this.pv.bWxRE = -700;
+                                        this.pv.ResultNumber = -700;
                                         this.pv.du = StringTable.ReadText033();
                                         this.pv.jt();
-                                        this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
+                                        this.pv.AddOrUpdateItemRow(this.pv.LoggedObjectPath, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
                                         this.pv.SaveSummaryRow();
                                         this.pv.du = StringTable.ReadText034();
                                         this.pv.eg = StringTable.ReadText035();
@@ -215,7 +215,7 @@ namespace ListExport
                     }
                     catch (Exception ex)
                     {
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText036(), ex.Message);
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText036(), ex.Message);
                     }
                     finally
                     {
@@ -342,7 +342,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText071(), StringTable.ReadText072(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText071(), StringTable.ReadText072(), ex.Message);
                 }
                 return tagName;
             }
@@ -390,7 +390,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
                 }
                 return node;
             }
@@ -434,7 +434,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
                 }
 
                 return beforeReplaceRulesString;
@@ -586,15 +586,15 @@ namespace ListExport
                             this.pk.ExportItemToFolder(this.pj, itemResult.Vr9RTZ(), 1, csomItem, false, this.NR0vx);
                         }
                         else
-                            LogProvider.eWkNW().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
+                            LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
                     }
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pk.bWxRE = -11;
+                        this.pk.ResultNumber = -11;
                         this.pk.du = StringTable.ReadText058();
-                        this.pk.xmw2z = ex.Message;
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
+                        this.pk.ResultRemarks = ex.Message;
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
                     }
                     finally
                     {
@@ -612,12 +612,12 @@ namespace ListExport
 
                     // Progress is logged once every 100 counts.
                     if (this.pk.handledItemCount % 100 == 0)
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.handledItemCount);
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.handledItemCount);
 
                 }
                 catch (Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText060(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText060(), ex.Message);
                 }
                 
             }
@@ -661,7 +661,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
                 }
 
                 return node;
@@ -698,7 +698,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
                 }
 
                 return beforeReplaceRulesString;
@@ -857,15 +857,15 @@ namespace ListExport
                             }
                         }
                         else
-                            LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), StringTable.ReadText041());
+                            LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), StringTable.ReadText041());
                     }
                     catch (Exception ex)
                     {
                         succeeded = false;
-                        this.pq.bWxRE = -11;
+                        this.pq.ResultNumber = -11;
                         this.pq.du = StringTable.ReadText042();
-                        this.pq.xmw2z = ex.Message;
-                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
+                        this.pq.ResultRemarks = ex.Message;
+                        LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
                     }
                     finally
                     {
@@ -881,7 +881,7 @@ namespace ListExport
                 }
                 catch (Exception ex)
                 {
-                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText043(), StringTable.ReadText044(), ex.Message);
+                    LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText043(), StringTable.ReadText044(), ex.Message);
                 }
                 
             }

@@ -51,7 +51,7 @@ namespace ExportTasks
                 
                 // The status starts as success and is downgraded to -1 below if no file key can be
                 // derived from the folder URL.
-                this.ResultInfo.bWxRE = 1;
+                this.ResultInfo.ResultNumber = 1;
                 this.Destination = this.SourceKey;
                 string folderId = await this.tf.__n3a21fcf66279c01ec0056d00();
                 this.FileKey = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(folderId);
@@ -59,8 +59,8 @@ namespace ExportTasks
                 // continues and the remaining fields are still filled.
                 if(string.IsNullOrEmpty(this.FileKey))
                 {
-                    this.ResultInfo.bWxRE = -1;
-                    this.RecordData.bWxRE = -1;
+                    this.ResultInfo.ResultNumber = -1;
+                    this.RecordData.ResultNumber = -1;
                     System.Threading.Interlocked.Increment(ref this.ti.crz.ErrorCount);
                 }
                 
@@ -73,10 +73,10 @@ namespace ExportTasks
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
             }
         }
@@ -92,8 +92,8 @@ namespace ExportTasks
             // still run, and true can still be returned.
             if(string.IsNullOrEmpty(await this.tf.__n3a21fcf66279c01ec0056d00()))
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
             }
             
             bool canExport = true;
@@ -104,7 +104,7 @@ namespace ExportTasks
                 // as skipped in both counters.
                 if(this.Settings.CurrentItem.agr.ImportFolderStructureOnly)
                 {
-                    this.ResultInfo.bWxRE = 0;
+                    this.ResultInfo.ResultNumber = 0;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
                     System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                     System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
@@ -114,20 +114,20 @@ namespace ExportTasks
                 {
                     // Removing the last segment (the item name) and any trailing '/' leaves the
                     // parent's path. Its comparison form depends on the item type below: folders
-                    // compare a decoded absolute URL against KSsPu, other items compare against
+                    // compare a decoded absolute URL against ObjectUrl, other items compare against
                     // the parent's own path.
                     string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
-                        // that escaped characters match the stored KSsPu value.
+                        // that escaped characters match the stored ObjectUrl value.
                         relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
                         // Only the one selected top-level folder passes. Any other folder is
                         // counted as skipped and is not exported.
-                        if (this.Settings.CurrentItem.KSsPu != relativeWebUrl)
+                        if (this.Settings.CurrentItem.ObjectUrl != relativeWebUrl)
                         {
-                            this.ResultInfo.bWxRE = 0;
+                            this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
                             System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                             
@@ -140,7 +140,7 @@ namespace ExportTasks
                     {
                         if((await this.tf.GetList().__n3a21fcf66279c01ec0056d00()) != relativeWebUrl)
                         {
-                            this.ResultInfo.bWxRE = 0;
+                            this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
                             System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                             System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
@@ -180,9 +180,9 @@ namespace ExportTasks
                         {
                             return true;
                         }
-                        this.ResultInfo.bWxRE = 0;
+                        this.ResultInfo.ResultNumber = 0;
                         this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
-                        this.RecordData.bWxRE = 0;
+                        this.RecordData.ResultNumber = 0;
                         
                         System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                         System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
@@ -193,10 +193,10 @@ namespace ExportTasks
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
                 canExport = false;
             }
@@ -238,10 +238,10 @@ namespace ExportTasks
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
             }
@@ -276,10 +276,10 @@ namespace ExportTasks
                 // A blank one fails the item before any directory is created.
                 if(string.IsNullOrWhiteSpace(rootWeb) || string.IsNullOrWhiteSpace(parentWeb))
                 {
-                    this.ResultInfo.bWxRE = -1;
-                    this.RecordData.bWxRE = -1;
+                    this.ResultInfo.ResultNumber = -1;
+                    this.RecordData.ResultNumber = -1;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                    this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText316();
+                    this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText316();
                     
                     Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError
                     (
@@ -431,19 +431,19 @@ namespace ExportTasks
             }
             catch(System.UnauthorizedAccessException accessException)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText273();
+                this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
             }
@@ -498,19 +498,19 @@ namespace ExportTasks
             }
             catch (System.UnauthorizedAccessException accessException)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText272();
-                this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText273();
+                this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
-                this.ResultInfo.bWxRE = -1;
-                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ResultNumber = -1;
+                this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
-                this.ResultInfo.xmw2z = exception.Message;
+                this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
             }

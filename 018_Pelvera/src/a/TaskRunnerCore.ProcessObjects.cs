@@ -98,8 +98,8 @@ namespace a
                                 // key would match the wrong item.
                                 if (SNrw1Z == null)
                                 {
-                                    bWxRE = -700;
-                                    xmw2z = "";
+                                    ResultNumber = -700;
+                                    ResultRemarks = "";
                                     ew = bo.cap() + keyColumn.Trim() + bo.chi();
 
                                     oJu9V();
@@ -112,8 +112,8 @@ namespace a
 
                                 if (kx == null)
                                 {
-                                    bWxRE = -700;
-                                    xmw2z = "";
+                                    ResultNumber = -700;
+                                    ResultRemarks = "";
                                     ew = bo.cap() + keyColumn.Trim() + bo.chj();
 
                                     oJu9V();
@@ -184,7 +184,7 @@ namespace a
                                         else
                                         {
                                             result = false;
-                                            bWxRE = -10;
+                                            ResultNumber = -10;
                                             objectName = sourceItem.Title;
                                             ew = bo.chk();
 
@@ -196,11 +196,11 @@ namespace a
                                     else if (jm.ItemOptions.Option == ExistingItemSettingsOptions.Skip)
                                     {
                                         result = false;
-                                        bWxRE = 2;
+                                        ResultNumber = 2;
                                         objectName = sourceItem.Title;
                                         ZV65k = jw.Title;
                                         ew = bo.chl();
-                                        xmw2z = "";
+                                        ResultRemarks = "";
 
                                         oJu9V();
                                     }
@@ -210,9 +210,9 @@ namespace a
                         else if (T3x3s)
                         {
                             result = false;
-                            bWxRE = -700;
+                            ResultNumber = -700;
                             ew = bo.cas();
-                            xmw2z = jMDAlZ;
+                            ResultRemarks = jMDAlZ;
 
                             oJu9V();
                             nh();
@@ -224,7 +224,7 @@ namespace a
             catch (Exception ex)
             {
                 result = false;
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.cat(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.cat(), ex.Message);
             }
 
             return result;
@@ -278,12 +278,12 @@ namespace a
                                 if (targetFolder.AssociatedItem != null && targetFolder.AssociatedItem.Exists)
                                     jw = targetFolder.AssociatedItem;
 
-                                bWxRE = 2;
+                                ResultNumber = 2;
                                 // jw is set just above only when the item exists, which the outer
                                 // condition already ensures.
                                 ZV65k = jw.Title;
                                 ew = bo.bva();
-                                xmw2z = "";
+                                ResultRemarks = "";
 
                                 oJu9V();
 
@@ -306,7 +306,7 @@ namespace a
             catch (Exception ex)
             {
                 result = false;
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chh(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chh(), ex.Message);
             }
 
             return result;
@@ -329,7 +329,7 @@ namespace a
             }
             catch (Exception ex)
             {
-                PelveraLog.Log.eWkNW().WriteToLog(bo.axb(), bo.chg(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.axb(), bo.chg(), ex.Message);
             }
         }
 
@@ -386,19 +386,19 @@ namespace a
                                         et = "";
                                         er = areaWeb.Url;
                                         eu = "";
-                                        bWxRE = -800;
+                                        ResultNumber = -800;
                                         objectName = areaWeb.Title;
                                         ZV65k = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
-                                            xmw2z = bo.bac();
+                                            ResultRemarks = bo.bac();
 
                                         oJu9V();
                                     }
                                 }
                                 catch (Exception ex)
                                 {
-                                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
+                                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
                                 }
                             }
                         }
@@ -421,19 +421,19 @@ namespace a
                                         et = "";
                                         er = subWeb.Url;
                                         eu = "";
-                                        bWxRE = -800;
+                                        ResultNumber = -800;
                                         objectName = subWeb.Title;
                                         ZV65k = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
-                                            xmw2z = bo.bac();
+                                            ResultRemarks = bo.bac();
 
                                         oJu9V();
                                     }
                                 }
                                 catch (Exception ex)
                                 {
-                                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chf(), ex.Message);
+                                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chf(), ex.Message);
                                 }
                             }
                         }
@@ -442,7 +442,7 @@ namespace a
             }
             catch (Exception ex)
             {
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.che(), ex.Message);
             }
         }
 
@@ -475,7 +475,7 @@ namespace a
                                 et = "";
                                 er = subArea.AreaUrl;
                                 eu = "";
-                                bWxRE = -800;
+                                ResultNumber = -800;
                                 objectName = subArea.AreaName;
                                 ZV65k = "";
                                 ew = bo.cha() + subArea.AreaName + bo.chb();
@@ -485,14 +485,14 @@ namespace a
                         }
                         catch (Exception ex)
                         {
-                            PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chc(), ex.Message);
+                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chc(), ex.Message);
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.chd(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.chd(), ex.Message);
             }
         }
 
@@ -544,8 +544,8 @@ namespace a
                             et = targetFolder.AbsoluteUrl;
                             eu = targetFolder.ContainingList.AbsoluteUrl;
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             errorDetails = string.Empty;
 
@@ -589,8 +589,8 @@ namespace a
                                             if (gu)
                                                 break;
 
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
 
                                             errorDetails = string.Empty;
 
@@ -612,7 +612,7 @@ namespace a
                                                 limitReached = true;
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                                 fa = version.ID.ToString();
                                                 fb = version.ID.ToString();
                                                 report = true;
@@ -666,7 +666,7 @@ namespace a
                                         catch (Exception ex)
                                         {
                                             report = true;
-                                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgv(), ex.Message);
+                                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgv(), ex.Message);
                                         }
                                         finally
                                         {
@@ -680,8 +680,8 @@ namespace a
                                 }
                             }
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             errorDetails = string.Empty;
 
@@ -744,7 +744,7 @@ namespace a
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
 
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                             }
                                             // The row reports the same version in both columns, so
                                             // a skipped current version shows as a single version.
@@ -756,7 +756,7 @@ namespace a
                                     catch (Exception ex)
                                     {
                                         report = true;
-                                        PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgw(), ex.Message);
+                                        PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgw(), ex.Message);
                                     }
                                 }
                             }
@@ -765,11 +765,11 @@ namespace a
                         {
                             copied = false;
                             report = true;
-                            bWxRE = -7;
-                            xmw2z = ex.Message;
+                            ResultNumber = -7;
+                            ResultRemarks = ex.Message;
                             ew = bo.asd();
 
-                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
+                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
                         }
                     }
                     else
@@ -784,9 +784,9 @@ namespace a
                         if (!string.IsNullOrEmpty(jh))
                         {
                             nothingExported = false;
-                            bWxRE = 2;
+                            ResultNumber = 2;
                             ew = bo.cdp();
-                            xmw2z = jh;
+                            ResultRemarks = jh;
                         }
                         else if (string.IsNullOrEmpty(ew))
                         {
@@ -795,7 +795,7 @@ namespace a
                             ZV65k = sourceFile.Name;
                             ep = bo.cgy();
                             ew = bo.cdq();
-                            bWxRE = 2;
+                            ResultNumber = 2;
                         }
                     }
                 }
@@ -804,11 +804,11 @@ namespace a
             {
                 copied = false;
                 report = true;
-                bWxRE = -7;
-                xmw2z = ex.Message;
+                ResultNumber = -7;
+                ResultRemarks = ex.Message;
                 ew = bo.asd();
 
-                PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgx(), ex.Message);
             }
             finally
             {
@@ -845,7 +845,7 @@ namespace a
                 eaBt();
 
                 if (gu)
-                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.cgx(), new object[] { sourceFile.AbsoluteUrl, bo.cgz() });
+                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.cgx(), new object[] { sourceFile.AbsoluteUrl, bo.cgz() });
             }
         }
 
@@ -889,8 +889,8 @@ namespace a
                             et = targetFolder.AbsoluteUrl;
                             eu = targetFolder.ParentFolder.AbsoluteUrl;
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             ev = "";
                             ew = "";
@@ -925,8 +925,8 @@ namespace a
                                             if (gu)
                                                 break;
 
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
 
                                             ev = "";
                                             ew = "";
@@ -948,7 +948,7 @@ namespace a
                                             {
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                                 report = true;
                                                 break;
                                             }
@@ -987,7 +987,7 @@ namespace a
                                         catch (Exception ex)
                                         {
                                             report = true;
-                                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgh(), ex.Message);
+                                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgh(), ex.Message);
                                         }
                                         finally
                                         {
@@ -998,8 +998,8 @@ namespace a
                                 }
                             }
 
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
 
                             ev = "";
                             ew = "";
@@ -1055,7 +1055,7 @@ namespace a
                                                 if (!ju.EnableVersioning && !ju.EnableMinorVersion)
                                                     ew = bo.cgg();
 
-                                                bWxRE = -10;
+                                                ResultNumber = -10;
                                             }
                                             report = true;
                                         }
@@ -1064,7 +1064,7 @@ namespace a
                                     catch (Exception ex)
                                     {
                                         report = true;
-                                        PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgi(), ex.Message);
+                                        PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgi(), ex.Message);
                                     }
                                 }
                             }
@@ -1073,11 +1073,11 @@ namespace a
                         {
                             copied = false;
                             report = true;
-                            bWxRE = -7;
-                            xmw2z = ex.Message;
+                            ResultNumber = -7;
+                            ResultRemarks = ex.Message;
                             ew = bo.asd();
 
-                            PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
+                            PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
                         }
                     }
                     else
@@ -1089,15 +1089,15 @@ namespace a
                         if (!string.IsNullOrEmpty(jh))
                         {
                             nothingExported = false;
-                            bWxRE = 2;
+                            ResultNumber = 2;
                             ew = bo.cdp();
-                            xmw2z = jh;
+                            ResultRemarks = jh;
                         }
                         else if (string.IsNullOrEmpty(ew))
                         {
                             nothingExported = false;
                             ew = bo.cdq();
-                            bWxRE = 2;
+                            ResultNumber = 2;
                         }
                     }
                 }
@@ -1106,11 +1106,11 @@ namespace a
             {
                 copied = false;
                 report = true;
-                bWxRE = -7;
-                xmw2z = ex.Message;
+                ResultNumber = -7;
+                ResultRemarks = ex.Message;
                 ew = bo.ә();
 
-                PelveraLog.Log.eWkNW().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
+                PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.asy(), bo.cgj(), ex.Message);
             }
             finally
             {
@@ -1140,7 +1140,7 @@ namespace a
                 eaBt();
 
                 if (gu)
-                    PelveraLog.Log.eWkNW().WriteToLog(bo.Ҹ(), bo.cgj(), new object[] { sourceItem.AbsoluteUrl, bo.cgl() });
+                    PelveraLog.Log.GetErrorLogWriter().WriteToLog(bo.Ҹ(), bo.cgj(), new object[] { sourceItem.AbsoluteUrl, bo.cgl() });
 
                 if (jw != null)
                 {

@@ -79,7 +79,7 @@ namespace ListUpdaterEngine
                                 // When the lookup column is missing, an error is recorded but fa
                                 // keeps its value from the previous folder. That stale login is
                                 // then looked up and may overwrite the error below.
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderCreatedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderCreatedBy))
                                 {
                                     this.fa = this.fe[this.fl.Metadata.FolderCreatedBy].ToString();
                                 }
@@ -258,7 +258,7 @@ namespace ListUpdaterEngine
                         case SystemUserUpdateOptions.UseTemplateProperty:
                             if (this.fe != null)
                             {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderModifiedBy))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderModifiedBy))
                                 {
                                     this.modifiedByAccount = this.fe[this.fl.Metadata.FolderModifiedBy].ToString();
                                 }
@@ -467,7 +467,7 @@ namespace ListUpdaterEngine
             {
                 // Errors are logged but not thrown, so a failed check reports nothing missing for
                 // this field.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.aju(), exception.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aju(), exception.Message);
             }
             finally
             {
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                 {
                     result = false;
                     contentType = null;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.ajq(), exception.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajq(), exception.Message);
                 }
                 finally
                 {
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             catch (Exception exception)
             {
                 result = null;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.ajp(), exception.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.ajp(), exception.Message);
             }
             return result;
         }
@@ -616,7 +616,7 @@ namespace ListUpdaterEngine
                         if (this.fe != null)
                         {
                             string lookupContentType = string.Empty;
-                            if (this.ooBIY.Columns.Contains(this.fl.Metadata.FileContentType))
+                            if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FileContentType))
                             {
                                 lookupContentType = this.fe[this.fl.Metadata.FileContentType].ToString();
                                 this.AddContentTypeSource(lookupContentType, ContentTypeSource.LookupFile);
@@ -668,7 +668,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.ajo(), exception.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajo(), exception.Message);
             }
             // fd must not be null here. null != string.Empty would count as an error.
             this.ec = this.fd != string.Empty;
@@ -711,7 +711,7 @@ namespace ListUpdaterEngine
                         case ContentTypeOptions.LookupRowColumnValue:
                             if (this.fe != null)
                             {
-                                if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderContentType))
                                 {
                                     this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
                                     this.AddContentTypeSource(this.fc, ContentTypeSource.LookupFile);
@@ -815,7 +815,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.ajn(), exception.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajn(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }
@@ -850,7 +850,7 @@ namespace ListUpdaterEngine
                     case ContentTypeOptions.LookupRowColumnValue:
                         if (this.fe != null)
                         {
-                            if (this.ooBIY.Columns.Contains(this.fl.Metadata.FolderContentType))
+                            if (this.ImportedMetadataTable.Columns.Contains(this.fl.Metadata.FolderContentType))
                             {
                                 this.fc = this.fe[this.fl.Metadata.FolderContentType].ToString();
                                 this.AddContentTypeSource(this.fc, ContentTypeSource.LookupFile);
@@ -891,7 +891,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.ajm(), exception.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajm(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }

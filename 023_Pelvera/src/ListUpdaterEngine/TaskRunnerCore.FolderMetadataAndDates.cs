@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
 					it = array[0];
 					R18Bs(it);
 				}
-				else if (ooBIY != null)
+				else if (ImportedMetadataTable != null)
 				{
 					hi = false;
 					ubryP = true;
@@ -47,7 +47,7 @@ namespace ListUpdaterEngine
 					hi = true;
 					it = array[0];
 				}
-				else if (ooBIY != null)
+				else if (ImportedMetadataTable != null)
 				{
 					hi = false;
 					ubryP = true;
@@ -141,7 +141,7 @@ namespace ListUpdaterEngine
 						case MetadataContentApprovalStatusOptions.MatchingValues:
 							if (array != null && array.Length != 0)
 							{
-								if (ooBIY.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
+								if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
 								{
 									approvalStatusError = mv(array[0][gn.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
 								}
@@ -168,7 +168,7 @@ namespace ListUpdaterEngine
 								iv = "";
 								break;
 							case MetadataApproverCommentOptions.MatchingColumn:
-								if (array != null && array.Length != 0 && ooBIY.Columns.Contains(gn.Metadata.FolderContentApprovalStatusComment))
+								if (array != null && array.Length != 0 && ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderContentApprovalStatusComment))
 								{
 									iv = array[0][gn.Metadata.FolderContentApprovalStatusComment].ToString();
 								}
@@ -407,20 +407,20 @@ namespace ListUpdaterEngine
 				{
 					// -704 marks an error while evaluating the rule; 20 marks an item skipped
 					// because its rule was not met, and that case increments jw.
-					bWxRE = -704;
+					ResultNumber = -704;
 					jl = b.y.agh();
 					if (umLokZ)
 					{
-						xmw2z = text;
+						ResultRemarks = text;
 					}
 					else
 					{
-						xmw2z = gv;
+						ResultRemarks = gv;
 					}
 				}
 				else
 				{
-					bWxRE = 20;
+					ResultNumber = 20;
 					jl = b.y.agi();
 					jw++;
 				}
@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
 			SetErrorOrWarningMessage(_modifiedByErrorDescription, hm);
 			// With no matching row, the prefix chosen depends on whether the item is also being
 			// rejected.
-			if (ubryP && !hi && ooBIY != null)
+			if (ubryP && !hi && ImportedMetadataTable != null)
 			{
 				if (!hf || hh || hg)
 				{
@@ -454,11 +454,11 @@ namespace ListUpdaterEngine
 				{
 					gj = true;
 				}
-				if (xmw2z != string.Empty && !xmw2z.EndsWith(b.y.aay()))
+				if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(b.y.aay()))
 				{
-					xmw2z += b.y.aay();
+					ResultRemarks += b.y.aay();
 				}
-				xmw2z = xmw2z + b.y.agl() + MetadataValidationMessage;
+				ResultRemarks = ResultRemarks + b.y.agl() + MetadataValidationMessage;
 				ne(it, MetadataValidationMessage);
 			}
 			if (!hf || yVWHu)
@@ -472,9 +472,9 @@ namespace ListUpdaterEngine
 			if (hh)
 			{
 				ju++;
-				bWxRE = -800;
+				ResultNumber = -800;
 				jl = b.y.agm();
-				xmw2z = b.y.agn();
+				ResultRemarks = b.y.agn();
 				errorDetails = string.Empty;
 				ZmeCY();
 				eaBt();
@@ -580,7 +580,7 @@ namespace ListUpdaterEngine
 						qPBhn = DateTime.MinValue;
 						if (it != null)
 						{
-							if (ooBIY.Columns.Contains(gn.Metadata.FolderCreatedDate))
+							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderCreatedDate))
 							{
 								text = it[gn.Metadata.FolderCreatedDate].ToString();
 							}
@@ -770,7 +770,7 @@ namespace ListUpdaterEngine
 						hs = DateTime.Now;
 						if (it != null)
 						{
-							if (ooBIY.Columns.Contains(gn.Metadata.FolderModifiedDate))
+							if (ImportedMetadataTable.Columns.Contains(gn.Metadata.FolderModifiedDate))
 							{
 								text5 = it[gn.Metadata.FolderModifiedDate].ToString();
 							}

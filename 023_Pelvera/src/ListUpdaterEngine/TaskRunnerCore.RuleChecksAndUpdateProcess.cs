@@ -23,25 +23,25 @@ namespace ListUpdaterEngine
     public partial class TaskRunnerCore : n, C0mct
     {
         /// <summary>
-        /// Loads only the current row qFzLeZ into XDP31, then checks whether a row filter matches
+        /// Loads only the current row qFzLeZ into RuleConditionTable, then checks whether a row filter matches
         /// it. Exactly one match gives Satisfied, anything else gives NotSatisfied. ErrorOccurred
-        /// is returned when XDP31 is null, when the mode or action has no filter branch, or when
+        /// is returned when RuleConditionTable is null, when the mode or action has no filter branch, or when
         /// the filter throws.
         /// </summary>
         private MetadataRuleValidationResult kr(out string message)
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
                     // The table must hold only this row, otherwise Select could count matches from
                     // earlier rows.
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         // AcceptChanges leaves the row in the Unchanged state, so the state filter
                         // that Select uses by default still returns it.
                         qFzLeZ.AcceptChanges();
@@ -54,7 +54,7 @@ namespace ListUpdaterEngine
                             // branch runs.
                             if (ga != string.Empty)
                             {
-                                DataRow[] rows = XDP31.Select(ga);
+                                DataRow[] rows = RuleConditionTable.Select(ga);
                                 if ((rows != null) && (rows.Length == 1))
                                 {
                                     result = MetadataRuleValidationResult.Satisfied;
@@ -67,7 +67,7 @@ namespace ListUpdaterEngine
                         }
                         else if (gz == ItemActionOptions.Delete && NcQwL != string.Empty)
                         {
-                            DataRow[] rows = XDP31.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;
@@ -87,11 +87,11 @@ namespace ListUpdaterEngine
                             // depend on ga being non-empty.
                             if (qyHdm)
                             {
-                                rows = XDP31.Select(rowFilter);
+                                rows = RuleConditionTable.Select(rowFilter);
                             }
                             else
                             {
-                                rows = XDP31.Select(ga);
+                                rows = RuleConditionTable.Select(ga);
                             }
                             if ((rows != null) && (rows.Length == 1))
                             {
@@ -122,14 +122,14 @@ namespace ListUpdaterEngine
         {
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         qFzLeZ.AcceptChanges();
                     }
 
@@ -137,7 +137,7 @@ namespace ListUpdaterEngine
                     {
                         if (NcQwL != string.Empty)
                         {
-                            DataRow[] rows = XDP31.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;
@@ -344,9 +344,9 @@ namespace ListUpdaterEngine
                     DataRow dr = null;
 
                     jn = b.y.aiv();
-                    xmw2z = "";
+                    ResultRemarks = "";
                     jl = "";
-                    bWxRE = 0;
+                    ResultNumber = 0;
 
                     try
                     {
@@ -758,8 +758,8 @@ namespace ListUpdaterEngine
                                 {
                                     // Without a usable reference field the row is counted as
                                     // failed with -700 and skipped.
-                                    bWxRE = -700;
-                                    xmw2z = "";
+                                    ResultNumber = -700;
+                                    ResultRemarks = "";
                                     jl = b.y.ark();
                                     ju++;
                                     ZmeCY();
@@ -774,9 +774,9 @@ namespace ListUpdaterEngine
                                 FgEbh(gr);
                                 jk = gk;
                                 jn = b.y.aiv();
-                                xmw2z = "";
+                                ResultRemarks = "";
                                 jl = "";
-                                bWxRE = 0;
+                                ResultNumber = 0;
                                 XqWYD();
 
                                 nf();
@@ -787,8 +787,8 @@ namespace ListUpdaterEngine
                                 // Clearing the cached path forces the next row to reopen a list
                                 // instead of reusing one that failed to load.
                                 parentListItemFolderPath = string.Empty;
-                                bWxRE = -700;
-                                xmw2z = localMessage;
+                                ResultNumber = -700;
+                                ResultRemarks = localMessage;
                                 jl = b.y.arm();
                                 ju++;
                                 nk();
@@ -802,8 +802,8 @@ namespace ListUpdaterEngine
                             // A failed open also clears the cached path, so the next row does not
                             // take the failed list as already open.
                             parentListItemFolderPath = string.Empty;
-                            bWxRE = -700;
-                            xmw2z = error.Message;
+                            ResultNumber = -700;
+                            ResultRemarks = error.Message;
                             jl = b.y.arm();
                             ju++;
                             nk();
@@ -824,8 +824,8 @@ namespace ListUpdaterEngine
                             // Clearing the cached path here means the next row opens its list
                             // again even if it shares this row's path.
                             parentListItemFolderPath = string.Empty;
-                            bWxRE = -700;
-                            xmw2z = b.y.aro();
+                            ResultNumber = -700;
+                            ResultRemarks = b.y.aro();
                             jl = b.y.arp();
                             ju++;
                             ZmeCY();
@@ -862,8 +862,8 @@ namespace ListUpdaterEngine
                             {
                                 if (!ky(ref newList))
                                 {
-                                    bWxRE = -2;
-                                    xmw2z = b.y.arq();
+                                    ResultNumber = -2;
+                                    ResultRemarks = b.y.arq();
                                     jl = b.y.aqa();
                                     ZmeCY();
                                     newList.Dispose();
@@ -884,8 +884,8 @@ namespace ListUpdaterEngine
                     // left the row above.
                     if (ZLQ3L == b.y.aec() && jr == null)
                     {
-                        bWxRE = -2;
-                        xmw2z = b.y.aro();
+                        ResultNumber = -2;
+                        ResultRemarks = b.y.aro();
                         jl = b.y.arr();
                         ZmeCY();
                         continue;

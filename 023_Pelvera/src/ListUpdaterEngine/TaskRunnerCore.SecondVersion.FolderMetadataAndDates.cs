@@ -31,7 +31,7 @@ namespace ListUpdaterEngine
                 {
                     // With no source table loaded, a missing row is not marked as a problem, so de
                     // keeps its earlier value.
-                    if ((this.ooBIY != null))
+                    if ((this.ImportedMetadataTable != null))
                     {
                         this.de = false;
                         this.ubryP = true;
@@ -49,7 +49,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    if ((this.ooBIY != null))
+                    if ((this.ImportedMetadataTable != null))
                     {
                         this.de = false;
                         this.ubryP = true;
@@ -165,7 +165,7 @@ namespace ListUpdaterEngine
                                 {
                                     // A missing status column gives an error message naming that
                                     // column instead of throwing on the row indexer.
-                                    if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
+                                    if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
                                     {
                                         this.approvalStatusError = this.it(matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
                                     }
@@ -198,7 +198,7 @@ namespace ListUpdaterEngine
                                     // set by the status switch above.
                                     if ((((matchingRows != null) 
                                                     && ((matchingRows.Length != 0) 
-                                                    && this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusComment)))))
+                                                    && this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusComment)))))
                                     {
                                         this.ep = matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusComment].ToString();
                                     }
@@ -473,20 +473,20 @@ namespace ListUpdaterEngine
             {
                 if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.ErrorOccurred))
                 {
-                    this.bWxRE = -704;
+                    this.ResultNumber = -704;
                     this.ff = a.y.ald();
                     if ((this.umLokZ == true))
                     {
-                        this.xmw2z = ruleMessage;
+                        this.ResultRemarks = ruleMessage;
                     }
                     else
                     {
-                        this.xmw2z = this.gt;
+                        this.ResultRemarks = this.gt;
                     }
                 }
                 else
                 {
-                    this.bWxRE = 20;
+                    this.ResultNumber = 20;
                     this.ff = a.y.ale();
                     this.fq = (this.fq + 1);
                 }
@@ -503,7 +503,7 @@ namespace ListUpdaterEngine
             // Which prefix is used depends on whether the item is still imported.
             if (((this.ubryP == true) 
                         && ((this.de == false) 
-                        && (this.ooBIY != null)))) {
+                        && (this.ImportedMetadataTable != null)))) {
                 if (((this.db == false) 
                             || ((this.dd == true) 
                             || (this.dc == true)))) {
@@ -525,12 +525,12 @@ namespace ListUpdaterEngine
                         this.gh = true;
                     }
                 }
-                if (((this.xmw2z != string.Empty) 
-                            && (false == this.xmw2z.EndsWith(a.y.ε()))))
+                if (((this.ResultRemarks != string.Empty) 
+                            && (false == this.ResultRemarks.EndsWith(a.y.ε()))))
                 {
-                    this.xmw2z = (this.xmw2z + a.y.ε());
+                    this.ResultRemarks = (this.ResultRemarks + a.y.ε());
                 }
-                this.xmw2z = (this.xmw2z + (a.y.alh() + this.MetadataValidationMessage));
+                this.ResultRemarks = (this.ResultRemarks + (a.y.alh() + this.MetadataValidationMessage));
                 jc(this.en, this.MetadataValidationMessage);
             }
             // yVWHu forces a skip even when the rules allow import.
@@ -546,9 +546,9 @@ namespace ListUpdaterEngine
                 if ((this.dd == true))
                 {
                     this.fo = (this.fo + 1);
-                    this.bWxRE = -800;
+                    this.ResultNumber = -800;
                     this.ff = a.y.ack();
-                    this.xmw2z = a.y.ali();
+                    this.ResultRemarks = a.y.ali();
                     this.errorDetails = string.Empty;
                     this.ZmeCY();
                     this.eaBt();
@@ -670,7 +670,7 @@ namespace ListUpdaterEngine
                             this.qPBhn = System.DateTime.MinValue;
                             if ((null != this.en))
                             {
-                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderCreatedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderCreatedDate))
                                 {
                                     createdValue = this.en[this.gl.Metadata.FolderCreatedDate].ToString();
                                 }
@@ -842,7 +842,7 @@ namespace ListUpdaterEngine
                             this.dp = System.DateTime.Now;
                             if ((null != this.en))
                             {
-                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderModifiedDate))
+                                if (this.ImportedMetadataTable.Columns.Contains(this.gl.Metadata.FolderModifiedDate))
                                 {
                                     modifiedValue = this.en[this.gl.Metadata.FolderModifiedDate].ToString();
                                 }

@@ -52,7 +52,7 @@ namespace ListUpdaterEngine
                             // With MappingOption 0 and a row column of the same name, the raw cell
                             // is used as it is and is not trimmed. Every other case goes through
                             // the column mappings.
-                            if (this.ooBIY.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -66,7 +66,7 @@ namespace ListUpdaterEngine
                                     if (string.Equals(columnMapping.type, u.abp(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         mapping = columnMapping;
-                                        if (this.ooBIY.Columns.Contains(columnMapping.Source))
+                                        if (this.ImportedMetadataTable.Columns.Contains(columnMapping.Source))
                                         {
                                             value = row[columnMapping.Source].ToString().Trim();
                                             break;
@@ -81,7 +81,7 @@ namespace ListUpdaterEngine
                                 // An empty mapped value falls back to the row's own column of the
                                 // same name, if there is one. A cell that is trimmed to empty also
                                 // falls back here.
-                                if (string.IsNullOrEmpty(value) && this.ooBIY.Columns.Contains(column.ColumnName))
+                                if (string.IsNullOrEmpty(value) && this.ImportedMetadataTable.Columns.Contains(column.ColumnName))
                                 {
                                     value = row[column.ColumnName.Trim()].ToString();
                                 }
@@ -187,7 +187,7 @@ namespace ListUpdaterEngine
                     {
                         // A failure in one column is logged and the loop moves to the next column.
                         // That column adds nothing to messages.
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 // The empty string means no messages were collected for this item.
@@ -205,7 +205,7 @@ namespace ListUpdaterEngine
             {
                 // On an outer failure the method also returns the empty string. hasErrors keeps
                 // whatever value it had by then.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -266,7 +266,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -281,7 +281,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -406,7 +406,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -466,7 +466,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.alh(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.alh(), ex.Message);
             }
         }
         /// <summary>
@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.alg(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.alg(), ex.Message);
             }
             return error;
         }
@@ -572,7 +572,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.ale(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.ale(), ex.Message);
             }
             return error;
         }
@@ -626,7 +626,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.ald(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.ald(), ex.Message);
             }
             return error;
         }
@@ -667,7 +667,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 // If the check throws, the field is treated as writable.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.aix(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
             }
 
             return false;
@@ -720,7 +720,7 @@ namespace ListUpdaterEngine
 
                         if (ZLQ3L == u.ua())
                         {
-                            if (this.ooBIY.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            if (this.ImportedMetadataTable.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
                             {
                                 value = row[column.ColumnName].ToString();
                             }
@@ -731,7 +731,7 @@ namespace ListUpdaterEngine
                                     if (string.Equals(columnMapping.type, u.abp(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         mapping = columnMapping;
-                                        if (this.ooBIY.Columns.Contains(columnMapping.Source))
+                                        if (this.ImportedMetadataTable.Columns.Contains(columnMapping.Source))
                                         {
                                             value = row[columnMapping.Source].ToString().Trim();
                                             break;
@@ -743,7 +743,7 @@ namespace ListUpdaterEngine
                                         }
                                     }
                                 }
-                                if (string.IsNullOrEmpty(value) && this.ooBIY.Columns.Contains(column.ColumnName))
+                                if (string.IsNullOrEmpty(value) && this.ImportedMetadataTable.Columns.Contains(column.ColumnName))
                                 {
                                     value = row[column.ColumnName.Trim()].ToString();
                                 }
@@ -834,7 +834,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -849,7 +849,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {

@@ -29,14 +29,14 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         // One row is created and reused for every item. Each mapped field
                         // overwrites its own column, so a column that no field writes keeps the
                         // value from the previous item.
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
 
                         // When the item has no values, the row is left as it was and the item name
@@ -133,7 +133,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xw(), e.__na125081a0ea7a5c88b26f709(), u.xx());
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), e.__na125081a0ea7a5c88b26f709(), u.xx());
                         }
                     }
                 }
@@ -142,7 +142,7 @@ namespace ListUpdaterEngine
                     // Any failure, such as a missing column or a null value, stops the copy at
                     // that field. Columns filled earlier keep this item's values and the rest keep
                     // the previous item's.
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xw(), (e.__na125081a0ea7a5c88b26f709() + u.vz() + ex.Message));
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), (e.__na125081a0ea7a5c88b26f709() + u.vz() + ex.Message));
                 }
             }
         }
@@ -155,16 +155,16 @@ namespace ListUpdaterEngine
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
 
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
                     // The table always holds at most this one row. Select therefore returns one
                     // row exactly when the current item meets the expression.
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         // The row is marked unchanged after it is added to the table.
                         qFzLeZ.AcceptChanges();
                     }
@@ -177,7 +177,7 @@ namespace ListUpdaterEngine
                             if (gg != string.Empty)
                             {
 
-                                DataRow[] drs = XDP31.Select(gg);
+                                DataRow[] drs = RuleConditionTable.Select(gg);
 
                                 if (drs != null && drs.Length == 1)
                                 {
@@ -194,7 +194,7 @@ namespace ListUpdaterEngine
                         {
                             if (NcQwL != string.Empty)
                             {
-                                DataRow[] drs = XDP31.Select(NcQwL);
+                                DataRow[] drs = RuleConditionTable.Select(NcQwL);
 
                                 if (drs != null && drs.Length == 1)
                                 {
@@ -218,11 +218,11 @@ namespace ListUpdaterEngine
                             // The guard above still checks only gg.
                             if (qyHdm)
                             {
-                                drs = XDP31.Select(rowFilter);
+                                drs = RuleConditionTable.Select(rowFilter);
                             }
                             else
                             {
-                                drs = XDP31.Select(gg);
+                                drs = RuleConditionTable.Select(gg);
                             }
 
                             if (drs != null && drs.Length == 1)
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                     // ErrorOccurred, with its message returned to the caller.
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     message = (u.xk() + ex.Message);
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xm(), ex.Message, gg);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xm(), ex.Message, gg);
                 }
             }
             return result;
@@ -257,14 +257,14 @@ namespace ListUpdaterEngine
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             message = "";
 
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         qFzLeZ.AcceptChanges();
                     }
                     // The delete rule is evaluated only in this mode. In any other mode the method
@@ -273,7 +273,7 @@ namespace ListUpdaterEngine
                     {
                         if (NcQwL != string.Empty)
                         {
-                            DataRow[] drs = XDP31.Select(NcQwL);
+                            DataRow[] drs = RuleConditionTable.Select(NcQwL);
 
                             if (drs != null && drs.Length == 1)
                             {
@@ -292,7 +292,7 @@ namespace ListUpdaterEngine
                 {
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     message = (u.xk() + ex.Message);
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xl(), ex.Message, gg);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xl(), ex.Message, gg);
                 }
             }
             return result;
@@ -329,7 +329,7 @@ namespace ListUpdaterEngine
                             // A failure on one field is logged and the search goes on with the
                             // next field.
                             cabField = null;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.xi(), u.xj(), exx.Message);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), u.xj(), exx.Message);
                         }
                     }
                 }
@@ -337,7 +337,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 cabField = null;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.xi(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), ex.Message);
             }
             return cabField;
         }
@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 result = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.xf(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.xf(), ex.Message);
             }
             return result;
         }
@@ -444,8 +444,8 @@ namespace ListUpdaterEngine
             gl = null;
 
             ZKG82Z = null;
-            S7Jev.Dispose();
-            S7Jev = null;
+            trackTable.Dispose();
+            trackTable = null;
 
             go.Dispose();
             go = null;
@@ -460,7 +460,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                if (gr == bWxRE)
+                if (gr == ResultNumber)
                 {
                     // L5xk8Z is 0 at the first occurrence of an error and goes up by one on each
                     // repeat. So this turns false on the 1001st consecutive occurrence of the same
@@ -492,28 +492,28 @@ namespace ListUpdaterEngine
                 // Only errors listed in fl.ErrorNumbers are counted, and only while
                 // fl.Metadata.CountAsError holds. Any other result restarts the count at this
                 // error.
-                if (fl.ErrorNumbers.Contains(bWxRE))
+                if (fl.ErrorNumbers.Contains(ResultNumber))
                 {
-                    if (gr == bWxRE && fl.Metadata.CountAsError)
+                    if (gr == ResultNumber && fl.Metadata.CountAsError)
                     {
                         L5xk8Z++;
                     }
                     else
                     {
                         L5xk8Z = 0;
-                        gr = bWxRE;
+                        gr = ResultNumber;
                     }
                 }
                 else
                 {
                     L5xk8Z = 0;
-                    gr = bWxRE;
+                    gr = ResultNumber;
                 }
 
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wu(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wu(), ex.Message);
             }
         }
 
@@ -590,13 +590,13 @@ namespace ListUpdaterEngine
                 if (gj != null)
                 {
                     gj.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z),  
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),  
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gj.Flush();
 
                     // A negative result code or any message text counts as a failure. Such an item
                     // is written to both the progress file and the failure file.
-                    if ((bWxRE < 0) || (xmw2z != string.Empty))
+                    if ((ResultNumber < 0) || (ResultRemarks != string.Empty))
                     {
                         HFGYp++;
                         MUwWw++;
@@ -617,12 +617,12 @@ namespace ListUpdaterEngine
                     // The message and remark are cleared after the line is written so they do not
                     // carry over to the next item.
                     ha = string.Empty;
-                    xmw2z = string.Empty;
+                    ResultRemarks = string.Empty;
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wt(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wt(), ex.Message);
             }
         }
 
@@ -642,14 +642,14 @@ namespace ListUpdaterEngine
                 if (gk != null)
                 {
                     gk.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z), 
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), 
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gk.Flush();
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wr(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wr(), ex.Message);
             }
         }
 
@@ -696,7 +696,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wp(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wp(), ex.Message);
             }
         }
 
@@ -720,7 +720,7 @@ namespace ListUpdaterEngine
             ho = 0;
             HFGYp = 0;
             zU60U = TaskRunnerCore.UpdateResult.Incomplete;
-            xmw2z = "";
+            ResultRemarks = "";
             ha = "";
             // The start time of the item is taken from local time.
             hb = DateTime.Now;
@@ -746,7 +746,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wo(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wo(), ex.Message);
             }
         }
 
@@ -829,12 +829,12 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.wl(), ex.Message, gb);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), ex.Message, gb);
                 }
             }
             else
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.wl(), u.wm());
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), u.wm());
                 he = string.Empty;
                 hf = string.Empty;
             }
@@ -855,7 +855,7 @@ namespace ListUpdaterEngine
             logDataSet = new Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings();
 
             gt = logDataSet.ExportLibraryPair;
-            Q1G7D = logDataSet.Library;
+            libraryTable = logDataSet.Library;
             UwP4Y = logDataSet.AssociatedField;
             lOsF0Z = logDataSet.ContentType;
             gu = logDataSet.LibraryColumn;
@@ -941,11 +941,11 @@ namespace ListUpdaterEngine
             {
                 // For SOAP faults the server's detail text is logged when present, because it
                 // carries the actual reason.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.wk(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.wk(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), ex.Message);
             }
             finally
             {
@@ -970,14 +970,14 @@ namespace ListUpdaterEngine
         {
             // The value -5 is negative, so ZmeCY always treats this as a failure and writes it to
             // the failure file.
-            bWxRE = -5;
+            ResultNumber = -5;
             hb = DateTime.Now;
             hc = u.vr();
 
             gz = sourceString;
             hd = "";
 
-            xmw2z = "";
+            ResultRemarks = "";
 
             // When no rule text is given, a default message is built from the column name.
             if (rulefailedString == string.Empty)
@@ -1003,11 +1003,11 @@ namespace ListUpdaterEngine
             {
                 // The lookup goes by primary key, the library name, so each library is added only
                 // once.
-                librowItem = Q1G7D.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
+                librowItem = libraryTable.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
 
                 if (librowItem == null)
                 {
-                    librowItem = Q1G7D.AddLibraryRow(e.__na125081a0ea7a5c88b26f709(), e.__n9adad7cd7c18e76640cc5020(),
+                    librowItem = libraryTable.AddLibraryRow(e.__na125081a0ea7a5c88b26f709(), e.__n9adad7cd7c18e76640cc5020(),
                         e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
 
                     bool isfirstItem = true;
@@ -1031,13 +1031,13 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.vq(), e.__na125081a0ea7a5c88b26f709(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), e.__na125081a0ea7a5c88b26f709(), ex.Message);
             }
             finally
             {
                 // Changes are accepted even when adding failed part way, so partly added rows stay
                 // in the settings.
-                Q1G7D.AcceptChanges();
+                libraryTable.AcceptChanges();
                 lOsF0Z.AcceptChanges();
                 librowItem = null;
             }
@@ -1083,8 +1083,8 @@ namespace ListUpdaterEngine
                                         continue;
                                     }
 
-                                    // This logs a failed rule item and overwrites bWxRE, gz, hd,
-                                    // ha and xmw2z for the current item.
+                                    // This logs a failed rule item and overwrites ResultNumber, gz, hd,
+                                    // ha and ResultRemarks for the current item.
                                     A0qkz(e.__na125081a0ea7a5c88b26f709(), item.ColumnName, "");
                                     UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
                                 }
@@ -1092,7 +1092,7 @@ namespace ListUpdaterEngine
                             }
                             catch (Exception exx)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.vq(), exx.Message);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), exx.Message);
                             }
                             finally
                             {
@@ -1127,7 +1127,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.vq(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), ex.Message);
             }
             finally
             {

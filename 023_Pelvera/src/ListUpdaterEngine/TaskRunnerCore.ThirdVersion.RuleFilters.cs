@@ -26,33 +26,33 @@ namespace ListUpdaterEngine
                 if (this.ge || this.ZISES)
                 {
                     // Without an imported table, only the fixed and custom columns are used.
-                    this.XDP31 = new DataTable();
+                    this.RuleConditionTable = new DataTable();
 
-                    if (this.ooBIY != null)
+                    if (this.ImportedMetadataTable != null)
                     {
                         // Clone copies only the schema, never the rows. Every imported column gets
                         // the suffix so its name cannot clash with the fixed file-property columns
                         // added below or with the custom field columns. The rename must run before
                         // those columns are added, because the loop only covers the cloned ones.
-                        this.XDP31 = this.ooBIY.Clone();
-                        foreach (DataColumn column in this.XDP31.Columns)
+                        this.RuleConditionTable = this.ImportedMetadataTable.Clone();
+                        foreach (DataColumn column in this.RuleConditionTable.Columns)
                             column.ColumnName += u.aaj();
                     }
 
-                    this.XDP31.Columns.Add(new DataColumn(u.ya(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yc(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yb(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.ye(), typeof(DateTime)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yf(), typeof(double)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yg(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yh(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yi(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yj(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.ym(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yk(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yl(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yn(), typeof(string)));
-                    this.XDP31.Columns.Add(new DataColumn(u.yo(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.ya(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yc(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yb(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.ye(), typeof(DateTime)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yf(), typeof(double)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yg(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yh(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yi(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yj(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.ym(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yk(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yl(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yn(), typeof(string)));
+                    this.RuleConditionTable.Columns.Add(new DataColumn(u.yo(), typeof(string)));
 
                     try
                     {
@@ -79,13 +79,13 @@ namespace ListUpdaterEngine
                     {
                         // Errors in building the filters are logged here so that the table set up
                         // above is kept.
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aak(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aak(), ex.Message);
                     }
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aal(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aal(), ex.Message);
             }
         }
 
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aai(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aai(), ex.Message);
             }
         }
 
@@ -185,7 +185,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aag(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aag(), ex.Message);
             }
         }
 
@@ -197,29 +197,29 @@ namespace ListUpdaterEngine
         {
             try
             {
-                if (this.XDP31 != null)
+                if (this.RuleConditionTable != null)
                 {
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
                     {
-                        if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.XDP31.Columns.Contains(field.GetInternalName() + u.xp()))
+                        if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.RuleConditionTable.Columns.Contains(field.GetInternalName() + u.xp()))
                         {
                             // The column type follows the field type: DateTime, Number (double),
                             // Currency (double), and string for all other types.
                             if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
-                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(DateTime)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(DateTime)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
-                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
-                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
                             else
-                                this.XDP31.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(string)));
+                                this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(string)));
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.aae(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aae(), ex.Message);
             }
         }
 
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
                                         // together.
                                         this.umLokZ = false;
                                         this.fy = this.fy + u.zv() + rule.SubRules.DisplayName + u.zw();
-                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.zv() + rule.SubRules.DisplayName + u.zw());
+                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zv() + rule.SubRules.DisplayName + u.zw());
                                     }
                                     // The break skips the reset below, so isFound stays true only
                                     // for the field that matched.
@@ -324,18 +324,18 @@ namespace ListUpdaterEngine
                                 flag = false;
                                 // A reference rule is valid only when its value names a column of
                                 // the imported table. With no imported table it always fails.
-                                flag = this.ooBIY != null && this.ooBIY.Columns.Contains(subRule.Value);
+                                flag = this.ImportedMetadataTable != null && this.ImportedMetadataTable.Columns.Contains(subRule.Value);
                             }
                             else
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.zz());
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zz());
                             }
                         }
                         if (!isFound)
                         {
                             this.umLokZ = false;
                             this.fy = this.fy + u.aaa() + rule.SubRules.DisplayName + u.aab();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.DisplayName + u.aab());
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.DisplayName + u.aab());
                         }
                         // flag is assigned only in the reference branch, so its last value also
                         // applies to the rules that come after it.
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
                         {
                             this.umLokZ = false;
                             this.fy = this.fy + u.aaa() + rule.SubRules.Value + u.aac();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.Value + u.aad());
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.Value + u.aad());
                         }
                     }
                     filter.Append(rule.InternalRule + u.vz());
@@ -353,7 +353,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), ex.Message);
             }
         }
 
@@ -471,7 +471,7 @@ namespace ListUpdaterEngine
             {
                 // Any exception counts as incompatible, so the rule is reported and not built.
                 result = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.ze(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ze(), ex.Message);
             }
             return result;
         }
@@ -492,9 +492,9 @@ namespace ListUpdaterEngine
                     this.qFzLeZ.Delete();
                     this.qFzLeZ = null;
                 }
-                if (this.XDP31 != null)
+                if (this.RuleConditionTable != null)
                 {
-                    this.XDP31.Rows.Clear();
+                    this.RuleConditionTable.Rows.Clear();
                 }
                 // Date placeholders are replaced in rowFilter. Resetting it to gg keeps the values of
                 // one item out of the next.
@@ -502,7 +502,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.yw(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yw(), ex.Message);
             }
         }
 
@@ -558,14 +558,14 @@ namespace ListUpdaterEngine
                     }
                     catch (Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.yv(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
                     }
                 }
                 this.rowFilter = expression;
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.yv(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
             }
         }
 
@@ -575,16 +575,16 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
 
                         if (dr != null)
                         {
                             object[] itemArray = dr.ItemArray;
-                            // ItemArray is assigned by position. This lines up only because XDP31
-                            // was cloned from ooBIY, so the imported columns come first and in the
+                            // ItemArray is assigned by position. This lines up only because RuleConditionTable
+                            // was cloned from ImportedMetadataTable, so the imported columns come first and in the
                             // same order. The file-property and custom columns after them are left
                             // as they were.
                             this.qFzLeZ.ItemArray = itemArray;
@@ -593,7 +593,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.yq(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.yq(), ex.Message);
                 }
             }
         }
@@ -607,11 +607,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
                         {
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
                         // Both dates are moved back by the offset in minutes from fq.b3xyB(). For
@@ -660,7 +660,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.yp(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.yp(), ex.Message);
                 }
             }
         }
@@ -678,11 +678,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
                         {
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
@@ -744,7 +744,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xz(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xz(), ex.Message);
                 }
             }
         }
@@ -761,11 +761,11 @@ namespace ListUpdaterEngine
             {
                 try
                 {
-                    if (this.XDP31 != null)
+                    if (this.RuleConditionTable != null)
                     {
                         if (this.qFzLeZ == null)
                         {
-                            this.qFzLeZ = this.XDP31.NewRow();
+                            this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
                         foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
@@ -819,7 +819,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xy(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xy(), ex.Message);
                 }
             }
         }

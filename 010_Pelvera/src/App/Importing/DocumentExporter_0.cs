@@ -322,15 +322,15 @@ namespace App.Importing
 						logInfo.Tag = Export.Data.ImportMessages.bhi();
 						if (errorText != string.Empty)
 						{
-							logInfo.Category = CombinePath(errorText, xmw2z);
+							logInfo.Category = CombinePath(errorText, ResultRemarks);
 						}
 						if (isCompleted)
 						{
-							ProcessFolderItem(folderLibIDAsFlId, fo4tZ.__na125081a0ea7a5c88b26f709(), "", "", "");
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), "", "", "");
 						}
 						else
 						{
-							ProcessFolderItem(folderLibIDAsFlId, fo4tZ.__na125081a0ea7a5c88b26f709(), parentPath, spTargetItem.__na125081a0ea7a5c88b26f709(), errorText);
+							ProcessFolderItem(folderLibIDAsFlId, libraryIdentity.__na125081a0ea7a5c88b26f709(), parentPath, spTargetItem.__na125081a0ea7a5c88b26f709(), errorText);
 						}
 					}
 					// For complete responses, a successful import is logged only when it was
@@ -531,7 +531,7 @@ namespace App.Importing
 			{
 				llCtxObj = query;
 				impResult = llCtxObj.Prefix;
-				identity = fo4tZ;
+				identity = libraryIdentity;
 				exErrorMsg = llCtxObj.Folder;
 				nwCurPath = GetRelativePath(identity, exErrorMsg);
 				llItemProps = GetDataRowValues(exErrorMsg, exErrorMsg, llCtxObj.MaxItems, true);
@@ -886,7 +886,7 @@ namespace App.Importing
 				{
 					if (importMethod == Export.Data.ImportMessages.м() || importMethod == Export.Data.ImportMessages.ң())
 					{
-						if (ooBIY != null)
+						if (ImportedMetadataTable != null)
 						{
 							itemsDRow = SelectRowsForPath(curPath);
 							// The lookup tries the current path first, then the list path with
@@ -966,7 +966,7 @@ namespace App.Importing
 								}
 							}
 						}
-						else if (ooBIY != null)
+						else if (ImportedMetadataTable != null)
 						{
 							itemsDRow = SelectRowsForPath(curPath);
 							if (itemsDRow != null && itemsDRow.Length == 0)

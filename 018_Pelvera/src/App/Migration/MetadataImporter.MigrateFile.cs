@@ -87,7 +87,7 @@ namespace App.Migration
                         catch (System.Exception ex)
                         {
                             downloadFailed = true;
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmc(), ex.Message);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), ex.Message);
                         }
                     }
                     else if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
@@ -141,7 +141,7 @@ namespace App.Migration
                         catch (System.Exception ex)
                         {
                             downloadFailed = true;
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cme(), ex.Message);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cme(), ex.Message);
                         }
                     }
                     else
@@ -158,7 +158,7 @@ namespace App.Migration
                         stream = listItem.__n0f3305955420f1db4e7d83b2(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Proxy);
 
                     if (stream != null)
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmf());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmf());
                 }
 
                 bool shouldUpload = true;
@@ -195,19 +195,19 @@ namespace App.Migration
                         {
                             System.Version existingVersionNumber = System.Version.Parse(existingVersionLabel);
                             isNewerVersion = versionNumber > existingVersionNumber;
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmg(), versionNumber, existingVersionNumber);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmg(), versionNumber, existingVersionNumber);
                         }
                     }
                     catch (System.Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
                     }
 
                     // A strictly later modified date wins on its own. Equal dates fall back to the
                     // version comparison.
                     shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
                     uODUA = shouldUpload;
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
                 }
                 else if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
                 {
@@ -272,25 +272,25 @@ namespace App.Migration
                             {
                                 double existingVersionNumber = System.Convert.ToDouble(existingVersionLabel);
                                 isNewerVersion = versionNumber > existingVersionNumber;
-                                Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmi(), versionNumber, existingVersionNumber);
+                                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmi(), versionNumber, existingVersionNumber);
                             }
                         }
                         catch (System.Exception ex)
                         {
-                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
+                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cir(), ex.Message);
                         }
                     }
 
                     shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
 
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmj(),
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmj(),
                         itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
 
                     if (!shouldUpload)
                     {
                         // A skip is reported with status 2 before returning, so the item still
                         // shows up in the outcome log.
-                        bWxRE = 2;
+                        ResultNumber = 2;
                         ed = Strings.cit();
                         oJu9V();
                     }
@@ -353,7 +353,7 @@ namespace App.Migration
                             if (created)
                             {
                                 ed = Strings.cmk();
-                                bWxRE = 1;
+                                ResultNumber = 1;
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
                                 ZV65k = targetFile.RpBinZ();
                                 eb = SiteSettings.__na125081a0ea7a5c88b26f709();
@@ -374,7 +374,7 @@ namespace App.Migration
                             }
                             else
                             {
-                                bWxRE = 1;
+                                ResultNumber = 1;
                                 ed = Strings.cml();
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
                                 ZV65k = targetFile.RpBinZ();
@@ -423,7 +423,7 @@ namespace App.Migration
                 // exists.
                 if (stream == null)
                 {
-                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmm());
+                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), Strings.cmm());
                     if (SiteSettings.__n44743630dc4ac83e8f128480() == 1 && shouldUpload == false)
                         return false;
                 }
@@ -535,7 +535,7 @@ namespace App.Migration
                                 }
                                 catch (System.Exception ex)
                                 {
-                                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(),
+                                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(),
                                         Strings.cmo(), targetFile.RpBinZ(), ex.Message);
                                 }
 
@@ -565,7 +565,7 @@ namespace App.Migration
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(),
+                                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(),
                                             Strings.cmp(), ex.Message);
                                     }
                                 }
@@ -594,14 +594,14 @@ namespace App.Migration
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(),
+                                            Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(),
                                                 Strings.cmq(), ex.Message);
                                         }
                                 }
                             }
                             catch (System.Exception ex)
                             {
-                                Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(),
+                                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(),
                                     Strings.cmr(), ex.Message);
                             }
 
@@ -623,7 +623,7 @@ namespace App.Migration
                                 }
                                 catch (System.Exception ex)
                                 {
-                                    Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cms(), ex.Message);
+                                    Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cms(), ex.Message);
                                 }
                             }
                         }
@@ -649,7 +649,7 @@ namespace App.Migration
 
                             PendingOperation pending =
                                 new PendingOperation(ea, objectName, ZV65k, eh, defaultApprovalState, eg, kc,
-                                xmw2z, tZAXpZ);
+                                ResultRemarks, tZAXpZ);
                             Kw9uNZ.Add(pending);
                             kc = string.Empty;
                         }
@@ -663,7 +663,7 @@ namespace App.Migration
                             defaultApprovalState = operation.u1wCR;
                             eg = operation.fvsLKZ;
                             ed = operation.dyo;
-                            bWxRE = operation.IivpQ;
+                            ResultNumber = operation.IivpQ;
                             oJu9V();
                         }
                     }
@@ -682,7 +682,7 @@ namespace App.Migration
                     }
                     catch (System.Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(),
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(),
                             Strings.cmu(), ex.Message);
                     }
                 }
@@ -695,7 +695,7 @@ namespace App.Migration
                     {
                         PendingOperation pendingOperation =
                             new PendingOperation(ea, objectName, ZV65k, eh, defaultApprovalState, eg, kc,
-                            xmw2z, tZAXpZ);
+                            ResultRemarks, tZAXpZ);
                         Kw9uNZ.Add(pendingOperation);
                         kc = string.Empty;
                     }
@@ -719,7 +719,7 @@ namespace App.Migration
                     }
                     catch (System.Exception ex)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(
                             Strings.bml(), Strings.cmv(), ex.Message);
                     }
                 }
@@ -727,12 +727,12 @@ namespace App.Migration
             catch (System.Exception ex)
             {
                 succeeded = false;
-                Logging.ExportLogger.eWkNW().WriteToLog(Strings.big(), Strings.cmc(), ex.Message);
+                Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.cmc(), ex.Message);
                 // Status -1 together with the exception message are the values oJu9V reports after
                 // isListRuleActive is set below.
-                bWxRE = -1;
+                ResultNumber = -1;
                 ed = Strings.cmw();
-                xmw2z = ex.Message;
+                ResultRemarks = ex.Message;
                 ea = exportItem.__na125081a0ea7a5c88b26f709();
             }
             finally

@@ -166,7 +166,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.adw(), "PrepareExport", ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adw(), "PrepareExport", ex.Message);
                 }
 
                 return result;
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting {
                     {
                         result = false;
                         to.mc++;
-                        to.bWxRE = F7qcWOmI.HasWarnings;
+                        to.ResultNumber = F7qcWOmI.HasWarnings;
                         to.kx = "File already exists";
                     }
 
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting {
                 catch (Exception ex)
                 {
                     result = false;
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.adw(), "Cannot Export File.", ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adw(), "Cannot Export File.", ex.Message);
                 }
 
                 return result;
@@ -302,7 +302,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.adu(), "Tagname", ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adu(), "Tagname", ex.Message);
                 }
 
                 return result;
@@ -333,10 +333,10 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    this.owner.bWxRE = F7qcWOmI.Error;
-                    this.owner.xmw2z = bg.adr();
+                    this.owner.ResultNumber = F7qcWOmI.Error;
+                    this.owner.ResultRemarks = bg.adr();
                     this.owner.kx = bg.acy();
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.ads(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ads(), ex.Message);
                 }
             }
 
@@ -365,7 +365,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.adq(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adq(), ex.Message);
                 }
             }
 
@@ -520,7 +520,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.adp(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adp(), ex.Message);
                 }
 
                 return this.packagePath;
@@ -558,7 +558,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.ado(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ado(), ex.Message);
                 }
 
                 return this.packagePath;
@@ -618,7 +618,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     catch (Exception ex)
                     {
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.adn(), ex.Message);
+                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adn(), ex.Message);
                     }
                 }
                 finally
@@ -686,7 +686,7 @@ namespace Pelvera.SPListX.Exporting {
                                 else
                                 {
                                     this.owner.kx = "File Created";
-                                    this.owner.bWxRE = F7qcWOmI.Success;
+                                    this.owner.ResultNumber = F7qcWOmI.Success;
                                 }
                             }
 
@@ -710,8 +710,8 @@ namespace Pelvera.SPListX.Exporting {
                         {
                             // This branch is reached only when the archive is null, meaning
                             // OpenOrCreate failed.
-                            this.owner.bWxRE = F7qcWOmI.NoActionTaken;
-                            this.owner.xmw2z = bg.acx();
+                            this.owner.ResultNumber = F7qcWOmI.NoActionTaken;
+                            this.owner.ResultRemarks = bg.acx();
                             this.owner.kx = bg.acy();
                             this.owner.lj = bg.acz();
                             result = false;
@@ -725,7 +725,7 @@ namespace Pelvera.SPListX.Exporting {
                         // the skip count.
                         this.owner.jg = true;
                         this.owner.mc++;
-                        this.owner.bWxRE = F7qcWOmI.HasWarnings;
+                        this.owner.ResultNumber = F7qcWOmI.HasWarnings;
                         this.owner.kx = "File already exists";
                     }
 
@@ -734,9 +734,9 @@ namespace Pelvera.SPListX.Exporting {
                 catch (Exception ex)
                 {
                     result = false;
-                    this.owner.bWxRE = F7qcWOmI.Error;
+                    this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "File(s) Cannot Export";
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.adi(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adi(), ex.Message);
                 }
 
                 return result;
@@ -784,7 +784,7 @@ namespace Pelvera.SPListX.Exporting {
                                 else
                                 {
                                     this.owner.kx = "Attachment Created";
-                                    this.owner.bWxRE = F7qcWOmI.Success;
+                                    this.owner.ResultNumber = F7qcWOmI.Success;
                                 }
                             }
 
@@ -805,8 +805,8 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         else
                         {
-                            this.owner.bWxRE = F7qcWOmI.NoActionTaken;
-                            this.owner.xmw2z = bg.acx();
+                            this.owner.ResultNumber = F7qcWOmI.NoActionTaken;
+                            this.owner.ResultRemarks = bg.acx();
                             this.owner.kx = bg.acy();
                             this.owner.lj = bg.acz();
                         }
@@ -816,7 +816,7 @@ namespace Pelvera.SPListX.Exporting {
                     {
                         // A skipped attachment sets jg false and does not increase the skip count.
                         this.owner.jg = false;
-                        this.owner.bWxRE = F7qcWOmI.HasWarnings;
+                        this.owner.ResultNumber = F7qcWOmI.HasWarnings;
                         this.owner.kx = "Attachment(s) already exists";
                     }
 
@@ -825,9 +825,9 @@ namespace Pelvera.SPListX.Exporting {
                 catch (Exception ex)
                 {
                     result = false;
-                    this.owner.bWxRE = F7qcWOmI.Error;
+                    this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "Attachment(s) Cannot Export";
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.adc(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adc(), ex.Message);
                 }
 
                 return result;
@@ -961,7 +961,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.act(), bg.acu(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.acu(), ex.Message);
                 }
 
                 return tagToReplace;
@@ -993,7 +993,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.aci(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.aci(), ex.Message);
                 }
 
                 return createNewPackage;
@@ -1013,7 +1013,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.acg(), bg.ach(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ach(), ex.Message);
                 }
 
                 return returnValue;
@@ -1095,7 +1095,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.ace(), bg.acf(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.ace(), bg.acf(), ex.Message);
                 }
 
                 return tagToReplace;

@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -244,7 +244,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -351,7 +351,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.ve());
+                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.ve());
                         }
                     }
                     catch (Exception ex)
@@ -359,11 +359,11 @@ namespace Pelvera.SPListX.Exporting
                         // The error code, message and detail are set on the collector before the
                         // finally block runs, so mj.it() sees them when it is called.
                         resultsPersisted = false;                        
-                        mj.bWxRE = -11;
+                        mj.ResultNumber = -11;
                         mj.ec = b.ar.vf();
-                        mj.xmw2z = ex.Message;
+                        mj.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
+                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
                     }
                     finally
                     {
@@ -384,12 +384,12 @@ namespace Pelvera.SPListX.Exporting
                     // Writes a progress entry every 100 on mj.handledItemCount; a count of 0 also matches.
                     if (mj.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
+                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vg(), ex.Message);                    
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vg(), ex.Message);                    
                 }
                                              
             }
@@ -546,7 +546,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -591,7 +591,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -707,17 +707,17 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Logged when the folder data is null or its check returns false;
                             // nothing is exported for it.
-                            __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.aza(), b.ar.azb());
+                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), b.ar.azb());
                         }
                     }
                     catch (Exception ex)
                     {
                         resultsPersisted = false;
-                        mr.bWxRE = -11;
+                        mr.ResultNumber = -11;
                         mr.ec = b.ar.bas();
-                        mr.xmw2z = ex.Message;
+                        mr.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
+                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
                     }
                     finally
                     {
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.azc(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.azc(), ex.Message);
                 }
             }
 
@@ -813,7 +813,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.ayz(), b.ar.wa(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ayz(), b.ar.wa(), ex.Message);
                 }                                                                                
             }
             
@@ -1011,7 +1011,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -1056,7 +1056,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -1152,17 +1152,17 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.ayx());
+                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.ayx());
                         }
                     }
                     catch (Exception ex)
                     {
                         resultsPersisted = false;                        
-                        ne.bWxRE = -11;
+                        ne.ResultNumber = -11;
                         ne.ec = b.ar.afn();
-                        ne.xmw2z = ex.Message;
+                        ne.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
+                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
                     }
                     finally
                     {
@@ -1181,12 +1181,12 @@ namespace Pelvera.SPListX.Exporting
                     // Writes a progress entry every 100 on ne.handledItemCount, including at 0.
                     if (ne.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
+                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayy(), ex.Message);                    
+                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayy(), ex.Message);                    
                 }
                                              
             }

@@ -96,14 +96,14 @@ namespace Pelvera.SPListX.Exporting
                             // Whether a physical file is exported decides which label is stored in
                             // ks for the result row.
                             ks = hw.FileOptions.ExportPhysicalFile ? bg.ayl() : bg.ayc();
-                            E1WXf = file.__na125081a0ea7a5c88b26f709();
+                            LoggedObjectPath = file.__na125081a0ea7a5c88b26f709();
                             kt = file.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                             ku = System.IO.Path.Combine(folderPath, fileName);
                             
                             lf = file.BYp5WZ();
                             OOkLy = 0;
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
                             lj = "";
                             kw = "";
                             kx = "";
@@ -232,8 +232,8 @@ namespace Pelvera.SPListX.Exporting
                                                     // The per-row fields are reset on every version so a
                                                     // failure on one version is not reported for the
                                                     // next.
-                                                    bWxRE = 0;
-                                                    xmw2z = "";
+                                                    ResultNumber = 0;
+                                                    ResultRemarks = "";
                                                     lj = "";
                                                     kw = "";
                                                     kx = "";
@@ -332,16 +332,16 @@ namespace Pelvera.SPListX.Exporting
                                                 else
                                                 { 
                                                     jg = true;
-                                                    bWxRE = -7;
-                                                    xmw2z = bg.ayo();
+                                                    ResultNumber = -7;
+                                                    ResultRemarks = bg.ayo();
                                                     kx = bg.adh();
-                                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
+                                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
                                                     return;
                                                 }
                                             }
                                             catch (System.Exception ex)
                                             {
-                                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayp(), ex.Message);
+                                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), ex.Message);
                                             }
                                             finally
                                             {
@@ -364,8 +364,8 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Resets the row fields from the version loop before the latest
                                 // copy is processed.
-                                bWxRE = 0;
-                                xmw2z = "";
+                                ResultNumber = 0;
+                                ResultRemarks = "";
                                 kw = "";
                                 lj = "";
                                 kx = "";
@@ -486,7 +486,7 @@ namespace Pelvera.SPListX.Exporting
 
                                                 // po runs only when the status code is 1 at this
                                                 // point, which depends on what the writers set.
-                                                if (bWxRE == 1)
+                                                if (ResultNumber == 1)
                                                 {
                                                     po(file.__na125081a0ea7a5c88b26f709(), la, kb, file.__nb51a80b70327edd44be69cbd().ToString());
                                                 }
@@ -500,7 +500,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayq(), ex.Message);
+                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayq(), ex.Message);
                                         }
                                         
                                     }
@@ -527,9 +527,9 @@ namespace Pelvera.SPListX.Exporting
                                 if (!string.IsNullOrEmpty(hl))
                                 {
                                     isSkipped = false;
-                                    bWxRE = -4;
+                                    ResultNumber = -4;
                                     kx = bg.ayf();
-                                    xmw2z = hl;
+                                    ResultRemarks = hl;
                                 }
                                 else if (string.IsNullOrEmpty(kx))
                                 {
@@ -549,10 +549,10 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             isWritten = false;
-                            bWxRE = -7;
-                            xmw2z = ex.Message;
+                            ResultNumber = -7;
+                            ResultRemarks = ex.Message;
                             kx = bg.adh();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
                         }
                     }
                     finally
@@ -577,10 +577,10 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     isWritten = false;
-                    bWxRE = -7;
-                    xmw2z = ex.Message;
+                    ResultNumber = -7;
+                    ResultRemarks = ex.Message;
                     kx = bg.adh();
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ays(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ays(), ex.Message);
                 }
                 finally
                 {
@@ -610,7 +610,7 @@ namespace Pelvera.SPListX.Exporting
                         if (jg)
                         { 
                             rb();
-                            pq(E1WXf, ku, 1, 1, 0, 0);
+                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                         Lrplb();
 
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
 
 
                     ks = bg.apk();
-                    E1WXf = item.__na125081a0ea7a5c88b26f709();
+                    LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
                     kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                     lf = pj(item);
 
@@ -687,8 +687,8 @@ namespace Pelvera.SPListX.Exporting
                     }
 
 
-                    bWxRE = 0;
-                    xmw2z = "";
+                    ResultNumber = 0;
+                    ResultRemarks = "";
                     kw = "";
                     kx = "";
                     la = System.DateTime.Now;
@@ -737,12 +737,12 @@ namespace Pelvera.SPListX.Exporting
                                             }
 
                                             ks = bg.axy();
-                                            E1WXf = version.__ne4c57ab5376b93f4b1464415().__na125081a0ea7a5c88b26f709();
+                                            LoggedObjectPath = version.__ne4c57ab5376b93f4b1464415().__na125081a0ea7a5c88b26f709();
                                             kt = version.__ne4c57ab5376b93f4b1464415().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                                             lf = pj(item);
                                             OOkLy = 0;
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
                                             kw = "";
                                             kx = "";
                                             lc = bg.aek();
@@ -794,7 +794,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.axz(), ex.Message);
+                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.axz(), ex.Message);
                                         }
                                         finally
                                         {
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // Version rows pass zeros for the last four
                                                 // counters, so they are logged without adding file
                                                 // counts.
-                                                pq(E1WXf + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
+                                                pq(LoggedObjectPath + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
                                             }
                                         }
                                     }
@@ -818,7 +818,7 @@ namespace Pelvera.SPListX.Exporting
                                 if ( item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
                                 {
                                    rb();
-                                 pq(E1WXf, ku, 1, 1, 0, 0);   
+                                 pq(LoggedObjectPath, ku, 1, 1, 0, 0);   
                                 }
                             }
                         }
@@ -881,7 +881,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 lc = "";
                                 ld = pi(item);
-                                E1WXf = item.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = item.__na125081a0ea7a5c88b26f709();
                                 kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                                 la = System.DateTime.Now;
                               
@@ -932,9 +932,9 @@ namespace Pelvera.SPListX.Exporting
                         mc += 1;
                         if (!string.IsNullOrEmpty(hl))
                         {
-                            bWxRE = -4;
+                            ResultNumber = -4;
                             kx = bg.ayf();
-                            xmw2z = hl;
+                            ResultRemarks = hl;
                         }
                         else if (string.IsNullOrEmpty(kx))
                         {
@@ -950,9 +950,9 @@ namespace Pelvera.SPListX.Exporting
                         jg = true;
                         // -700 marks a failure in a list item, as distinct from the -7 used for
                         // documents.
-                        bWxRE = -700;
-                        xmw2z = ex.Message;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.act(), bg.ayh(), ex.Message);
+                        ResultNumber = -700;
+                        ResultRemarks = ex.Message;
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ayh(), ex.Message);
                     }
                     finally
                     {
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && currentList.__n44743630dc4ac83e8f128480() != 1)    
                          {
 
-                            if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && bWxRE == 1)
+                            if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && ResultNumber == 1)
                             {
                              
                                 if (isNested == false)
@@ -1014,7 +1014,7 @@ namespace Pelvera.SPListX.Exporting
                             lt = 0;
 
                             rb();
-                            pq(E1WXf, ku, 1, 1, 0, 0);
+                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
 
                         Lrplb();
@@ -1105,7 +1105,7 @@ namespace Pelvera.SPListX.Exporting
                             {
 
                                 attachment = item.__nfc0d25438ea2676ecba47270().QmDoL(attachmentName);
-                                E1WXf = attachment.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = attachment.__na125081a0ea7a5c88b26f709();
                                 jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
                                 lc = jc.ToString();
 
@@ -1157,7 +1157,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A failure on one attachment is logged and the loop moves on to
                                 // the rest.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
                             }
                             finally
                             {
@@ -1167,11 +1167,11 @@ namespace Pelvera.SPListX.Exporting
                                 rb();
                                 if (alreadyExists == true && isWritten == false)
                                 {
-                                    pq(E1WXf, ku, 0, 0, 0, 0);
+                                    pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 }
                                 else
                                 {
-                                    pq(E1WXf, ku, 0, 0, 1, 1);
+                                    pq(LoggedObjectPath, ku, 0, 0, 1, 1);
                                 }
                             }
                         }
@@ -1186,13 +1186,13 @@ namespace Pelvera.SPListX.Exporting
                         {
                             kx = bg.axv();
                             rb();
-                            pq(E1WXf, ku, 1, 1, 0, 0);
+                            pq(LoggedObjectPath, ku, 1, 1, 0, 0);
                         }
                     }
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
                 }
                 finally
                 {

@@ -117,14 +117,14 @@ namespace Pelvera.SPListX.Exporting
                     this.kr = bg.aov();
                     this.ks = bg.aow();
                     this.kt = location.__na125081a0ea7a5c88b26f709(); //location.ItemUrl;
-                    this.E1WXf = itemUrl + bg.җ();
+                    this.LoggedObjectPath = itemUrl + bg.җ();
 
                     this.ku = folderPath;
                     this.lf = location.BYp5WZ();
                     //Set the default progress values
                     this.OOkLy = 1;
-                    this.xmw2z = "";
-                    this.bWxRE = 0;
+                    this.ResultRemarks = "";
+                    this.ResultNumber = 0;
                     this.kw = "";
                     this.kx = "";
                     // lc and ld both start from the same default value before the progress
@@ -168,7 +168,7 @@ namespace Pelvera.SPListX.Exporting
                                 // caller skip to the next item.
                                 if (parentItem != null && parentItem.__n7833a596e91f83b1fc5ecb62() && !exportFileOnly)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                                         bg.aox(),
                                         bg.ә(), String.Format(bg.aoy(), parentItem.BYp5WZ()));
                                     return false;
@@ -196,9 +196,9 @@ namespace Pelvera.SPListX.Exporting
                                 if (!string.IsNullOrEmpty(hl))
                                 {
                                     filterFailed = true;
-                                    bWxRE = -4;
+                                    ResultNumber = -4;
                                     kx = bg.aoz();
-                                    xmw2z = ou(bg.apa(), hl);
+                                    ResultRemarks = ou(bg.apa(), hl);
                                     this.lj = string.Concat(bg.apb(), location.GetList().__na125081a0ea7a5c88b26f709(), bg.apc());
                                     lw = 0;
                                 }
@@ -218,7 +218,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        bWxRE = 0;
+                                        ResultNumber = 0;
                                         ku = "";
                                         kx = bg.ape();
                                     }
@@ -236,7 +236,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (System.Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                             bg.apf(), bg.apg(), ex.Message);
                     }
 
@@ -249,7 +249,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                         bg.aen(), bg.aph(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
                 }
             }
@@ -294,7 +294,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                         bg.aen(), bg.api(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
 
                 }

@@ -74,7 +74,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// Failures are only logged. The partly replaced name is still returned, so some
 				// placeholders may stay unreplaced in it.
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.akx(), ex.Message);
 			}
 
@@ -153,7 +153,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bbe(), ex.Message);
 			}
 
@@ -202,9 +202,9 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// Unlike the other name builders, a failure here also sets the shared status code
 				// and message, so the caller can see it.
-				bWxRE = -700;
-				xmw2z = ex.Message;
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				ResultNumber = -700;
+				ResultRemarks = ex.Message;
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bbd(), ex.Message);
 			}
 
@@ -230,7 +230,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bba(), ex.Message);
 			}
 
@@ -262,7 +262,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.baz(), ex.Message);
 			}
 
@@ -327,11 +327,11 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception sourceEx)
 						{
 							//	Log the error message and continue the iteration
-							bWxRE = -1;
-							xmw2z = be.bad();
+							ResultNumber = -1;
+							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { sourceEx.Message, fileURL });
 						}
 					}
@@ -355,11 +355,11 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception sourceEx)
 						{
 							//	Log the error message and continue the iteration
-							bWxRE = -1;
-							xmw2z = be.bad();
+							ResultNumber = -1;
+							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.baf(), sourceEx.Message, fileURL });
 						}
 					}
@@ -378,7 +378,7 @@ namespace Pelvera.SPListX.Exporting
 					if (!a.ai.vv(fileName))
 					{
 						fileMode = FileMode.CreateNew;
-						bWxRE = 1;
+						ResultNumber = 1;
 						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
 							dt = be.akm();
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
 					else
 					{
 						fileMode = FileMode.Truncate;
-						bWxRE = 3;
+						ResultNumber = 3;
 					}
 
 					try
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							writeSuccessful = false;
 							nc5jg = true;
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.bah(), contentExp.Message, fileURL });
 
 							#region Incomplete File Content Handling
@@ -452,22 +452,22 @@ namespace Pelvera.SPListX.Exporting
 								}
 								else
 								{
-									bWxRE = -1;
+									ResultNumber = -1;
 									dt = be.bai();
-									xmw2z = be.bad();
+									ResultRemarks = be.bad();
 									ef = be.aiz();
 								}
 							}
 							catch (Exception ex)
 							{
-								bWxRE = -1;
+								ResultNumber = -1;
 								dt = be.bai();
-								xmw2z = be.bad();
+								ResultRemarks = be.bad();
 								ef = be.aiz();
 								writeSuccessful = false;
 								nc5jg = true;
 
-								__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+								__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.baj(), ex.Message, fileURL });
 							}
 							#endregion
@@ -475,85 +475,85 @@ namespace Pelvera.SPListX.Exporting
 					}
 					catch (System.ArgumentException argEx)
 					{
-						bWxRE = -1;
+						ResultNumber = -1;
 						dt = be.bai();
-						xmw2z = be.bak();
+						ResultRemarks = be.bak();
 						ef = be.aiz();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bal(), fileName, argEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.bam(), strLogPath);
+						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.bam(), strLogPath);
 					}
 					catch (System.IO.PathTooLongException ptooLongEx)
 					{
-						bWxRE = -1;
+						ResultNumber = -1;
 						dt = be.bai();
-						xmw2z = be.ban();
+						ResultRemarks = be.ban();
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.bao(), fileName, ptooLongEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.UnauthorizedAccessException accessEx)
 					{
 						// An access error on a new file gets its own code (-2), which tells it
 						// apart from a failure while overwriting.
-						if (bWxRE == 1)
+						if (ResultNumber == 1)
 						{
-							bWxRE = -2;
+							ResultNumber = -2;
 						}
 						else
 						{
-							bWxRE = -1;
+							ResultNumber = -1;
 						}
 
 						dt = be.bai();
-						xmw2z = be.bap();
+						ResultRemarks = be.bap();
 						int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(accessEx);
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.baq(), fileName, hResult, accessEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.IO.IOException ioEx)
 					{
-						bWxRE = -3;
+						ResultNumber = -3;
 						dt = be.bai();
-						xmw2z = be.bar();
+						ResultRemarks = be.bar();
 						int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(ioEx);
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.bas(), fileName, hResult, ioEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.OutOfMemoryException memEx)
 					{
-						bWxRE = -1;
-						xmw2z = be.bat();
+						ResultNumber = -1;
+						ResultRemarks = be.bat();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bau(), fileName, memEx.Message);
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 						ef = be.aiz();
 					}
 					catch (Exception ex)
 					{
-						bWxRE = -1;
-						xmw2z = be.bav();
+						ResultNumber = -1;
+						ResultRemarks = be.bav();
 						string strLogPath = string.Format(be.baw(), fileName, ex.Message);
 						ef = be.aiz();
 						writeSuccessful = false;
-						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+						__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					finally
 					{
 						// Change the action and information when the file is truncated.
-						if (bWxRE == 3)
+						if (ResultNumber == 3)
 						{
-							if (string.IsNullOrEmpty(xmw2z))
+							if (string.IsNullOrEmpty(ResultRemarks))
 							{
 								if (currentList.__n44743630dc4ac83e8f128480() == 1)
 								{
@@ -597,11 +597,11 @@ namespace Pelvera.SPListX.Exporting
 			catch (Exception contentReadEx)
 			{
 				//	Log the error message and continue the iteration
-				bWxRE = -1;
-				xmw2z = be.bav();
+				ResultNumber = -1;
+				ResultRemarks = be.bav();
 				ef = be.aiz();
 				writeSuccessful = false;
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.ajd(), be.bae(), new object[] { contentReadEx.Message, fileURL });
 			}
 			finally
@@ -661,7 +661,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// Update the export summary.
-					if (bWxRE == 1)
+					if (ResultNumber == 1)
 					{
 						el += ge;
 						eo += ge;
@@ -684,7 +684,7 @@ namespace Pelvera.SPListX.Exporting
 							}
 						}
 					}
-					else if (bWxRE == 3)
+					else if (ResultNumber == 3)
 					{
 						el += ge;
 						eo += ge;
@@ -711,7 +711,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.ags(), be.bac(), new object[] { fileName, ex.Message });
 			}
 		}
@@ -764,13 +764,13 @@ namespace Pelvera.SPListX.Exporting
 				catch (ApplicationException appEx)
 				{
 					bnj = appEx.Message;
-					__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+					__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 							be.azd(), be.bab(), appEx.Message);
 				}
 				catch (Exception ex)
 				{
 					bnj = ex.Message;
-					__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+					__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 							be.azd(), be.bab(), ex.Message);
 				}
 			}
@@ -809,7 +809,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azx(), ex.Message);
 			}
 			finally
@@ -847,7 +847,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azv(), ex.Message);
 			}
 			finally
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azu(), ex.Message);
 			}
 			finally
@@ -930,7 +930,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception dataEx)
 						{
 							error.AppendFormat(be.azp(), enmDCol.BYp5WZ(), dataEx.Message);
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ags(), be.azq(), new object[] { enmDCol.BYp5WZ(), dispName, dataColumn.eHtMe, dataEx.Message });
 						}
 						finally
@@ -1001,7 +1001,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception eventEx)
 						{
 							error.AppendFormat(be.azp(), enmDCol.BYp5WZ(), eventEx.Message);
-							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ags(), be.azq(), new object[] { enmDCol.BYp5WZ(), dispName, dataColumn.eHtMe, eventEx.Message });
 						}
 						finally
@@ -1018,7 +1018,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.ags(), be.azq(), ex.Message);
 			}
 			finally
@@ -1166,7 +1166,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+				__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azo(), ex.Message);
 			}
 		}

@@ -6,8 +6,8 @@ namespace Pelvera.SPListX.Exporting
     public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
-        /// Writes one file or one file version to targetPath and sets the status fields (bWxRE, ec,
-        /// xmw2z, eo) used by the summary report. It returns true only when the content was written
+        /// Writes one file or one file version to targetPath and sets the status fields (ResultNumber, ec,
+        /// ResultRemarks, eo) used by the summary report. It returns true only when the content was written
         /// in full. sourceFile must be one of the two item types; any other type, or null, writes
         /// nothing and returns false.
         /// </summary>
@@ -51,11 +51,11 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (System.Exception ex)
                         {
-                            bWxRE = -1;
-                            xmw2z = b.ar.acv();
+                            ResultNumber = -1;
+                            ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
                         }
                     }
                     else if (typeof(__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
@@ -78,11 +78,11 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (System.Exception ex)
                         {
-                            bWxRE = -1;
-                            xmw2z = b.ar.acv();
+                            ResultNumber = -1;
+                            ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.acy(), ex.Message, sourceUrl });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.acy(), ex.Message, sourceUrl });
                         }
                     }
                     else
@@ -97,7 +97,7 @@ namespace Pelvera.SPListX.Exporting
                     if (a.t.pb(targetPath) == false)
                     {
                         fileMode = System.IO.FileMode.CreateNew;
-                        bWxRE = 1;
+                        ResultNumber = 1;
                         if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
                             ec = b.ar.acz();
@@ -110,7 +110,7 @@ namespace Pelvera.SPListX.Exporting
                     else
                     {
                         fileMode = System.IO.FileMode.Truncate;
-                        bWxRE = 3;
+                        ResultNumber = 3;
                     }
                     try
                     {
@@ -136,7 +136,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             isSaved = false;
                             deleteOnFailure = true;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.adb(), ex.Message, sourceUrl });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.adb(), ex.Message, sourceUrl });
                             try
                             {
                                 // Falls back to the second protocol only if the first attempt
@@ -158,21 +158,21 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    bWxRE = -1;
+                                    ResultNumber = -1;
                                     ec = b.ar.adc();
-                                    xmw2z = b.ar.acv();
+                                    ResultRemarks = b.ar.acv();
                                     eo = b.ar.acw();
                                 }
                             }
                             catch (System.Exception retryEx)
                             {
-                                bWxRE = -1;
+                                ResultNumber = -1;
                                 ec = b.ar.adc();
-                                xmw2z = b.ar.acv();
+                                ResultRemarks = b.ar.acv();
                                 eo = b.ar.acw();
                                 isSaved = false;
                                 deleteOnFailure = true;
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.ade(), retryEx.Message, sourceUrl });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.ade(), retryEx.Message, sourceUrl });
                             }
                         }
                     }
@@ -180,85 +180,85 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // An ArgumentException from opening the path is logged to a different log
                         // category from the other failures.
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adf();
+                        ResultRemarks = b.ar.adf();
                         eo = b.ar.acw();
                         isSaved = false;
                         string message = string.Format(b.ar.adg(), new object[] { targetPath, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.adh(), message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.adh(), message);
                     }
                     catch (System.IO.PathTooLongException ex)
                     {
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adi();
+                        ResultRemarks = b.ar.adi();
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adj(), new object[] { targetPath, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (System.UnauthorizedAccessException ex)
                     {
                         // A status of 1 means the file did not exist and CreateNew was chosen.
                         // Access denied while creating a new file is reported as -2, so it stays
                         // distinct from access denied on an existing file (-1).
-                        if (bWxRE == 1)
+                        if (ResultNumber == 1)
                         {
-                            bWxRE = -2;
+                            ResultNumber = -2;
                         }
                         else
                         {
-                            bWxRE = -1;
+                            ResultNumber = -1;
                         }
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adk();
+                        ResultRemarks = b.ar.adk();
                         // The HRESULT is logged so the exact Win32 cause, such as a sharing
                         // violation or access denied, can be told apart.
                         int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(ex);
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adl(), new object[] { targetPath, hResult, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (System.IO.IOException ex)
                     {
                         // Every other IO failure, such as a locked file or a full disk, is
                         // reported as -3, separate from the general -1 code.
-                        bWxRE = -3;
+                        ResultNumber = -3;
                         ec = b.ar.adc();
-                        xmw2z = b.ar.adm();
+                        ResultRemarks = b.ar.adm();
                         int hResult = System.Runtime.InteropServices.Marshal.GetHRForException(ex);
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adn(), new object[] { targetPath, hResult, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (OutOfMemoryException ex)
                     {
-                        bWxRE = -1;
-                        xmw2z = b.ar.ado();
+                        ResultNumber = -1;
+                        ResultRemarks = b.ar.ado();
                         isSaved = false;
                         string message = string.Format(b.ar.adp(), new object[] { targetPath, ex.Message });
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                         eo = b.ar.acw();
                     }
                     catch (System.Exception ex)
                     {
-                        bWxRE = -1;
-                        xmw2z = b.ar.adq();
+                        ResultNumber = -1;
+                        ResultRemarks = b.ar.adq();
                         string message = string.Format(b.ar.adr(), new object[] { targetPath, ex.Message });
                         eo = b.ar.acw();
                         isSaved = false;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     finally
                     {
                         // Status 3 means an existing file was being overwritten. The status text
                         // then depends on whether an error message was set during the attempt.
-                        if (bWxRE == 3)
+                        if (ResultNumber == 3)
                         {
-                            if (string.IsNullOrEmpty(xmw2z) == true)
+                            if (string.IsNullOrEmpty(ResultRemarks) == true)
                             {
                                 if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
@@ -300,11 +300,11 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                bWxRE = -1;
-                xmw2z = b.ar.adq();
+                ResultNumber = -1;
+                ResultRemarks = b.ar.adq();
                 eo = b.ar.acw();
                 isSaved = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
             }
             finally
             {
@@ -363,7 +363,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Counters move only on success. Case 1 counts a newly created file and case 3
                     // counts an overwrite. gr is added to both size totals in both cases.
-                    switch (bWxRE)
+                    switch (ResultNumber)
                     {
                         case 1:
                             eu += gr;
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.act(), new object[] { targetPath, ex.Message });
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.act(), new object[] { targetPath, ex.Message });
             }
         }
 
@@ -460,12 +460,12 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.ApplicationException ex)
                 {
                     azw = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
                 }
                 catch (System.Exception ex)
                 {
                     azw = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
                 }
             }
         }
@@ -501,7 +501,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.ұ(), b.ar.ack(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ack(), ex.Message);
             }
             finally
             {
@@ -538,7 +538,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.ұ(), b.ar.aci(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.aci(), ex.Message);
             }
             finally
             {
@@ -571,7 +571,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.ұ(), b.ar.acf(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.acf(), ex.Message);
             }
             finally
             {
@@ -619,7 +619,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             errors.AppendFormat(b.ar.aca(), column.BYp5WZ(), ex.Message);
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
                         }
                         finally
                         {
@@ -689,7 +689,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             errors.AppendFormat(b.ar.aca(), column.BYp5WZ(), ex.Message);
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
                         }
                         finally
                         {
@@ -706,7 +706,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.acb(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), ex.Message);
             }
             finally
             {
@@ -853,50 +853,50 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 catch (System.Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.abt(), b.ar.abu(), ex.Message);
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abu(), ex.Message);
                                 }
                             }
                             // dr holds the current column name for error reporting, so it is
                             // cleared when the row is done.
                             dr = "";
                             MetadataFileWriter.D9k1V();
-                            bWxRE = 1;
+                            ResultNumber = 1;
                             fb++;
                             ec = b.ar.abv();
                         }
                         else
                         {
-                            bWxRE = -1;
+                            ResultNumber = -1;
                             eb = b.ar.ban();
                             ec = b.ar.abw();
                         }
                     }
                     else
                     {
-                        bWxRE = -1;
+                        ResultNumber = -1;
                         eb = b.ar.ban();
                         ec = b.ar.abw();
                     }
                 }
                 catch (System.Exception ex)
                 {
-                    bWxRE = -1;
+                    ResultNumber = -1;
                     ec = b.ar.abw();
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.abt(), b.ar.abx(), ex);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abx(), ex);
                 }
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.aby(), b.ar.abx(), ex);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.aby(), b.ar.abx(), ex);
             }
             finally
             {
-                // Any message gathered in eb marks the row as failed and is appended to xmw2z,
+                // Any message gathered in eb marks the row as failed and is appended to ResultRemarks,
                 // even when the row itself was written.
                 if (eb != string.Empty)
                 {
                     ec = b.ar.abw();
-                    xmw2z = jr(xmw2z, b.ar.abz() + eb);
+                    ResultRemarks = jr(ResultRemarks, b.ar.abz() + eb);
                 }
             }
         }
@@ -916,7 +916,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.abl(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abl(), ex.Message);
             }
         }
 
@@ -936,7 +936,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.abk(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abk(), ex.Message);
             }
         }
 
@@ -977,7 +977,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.abj(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abj(), ex.Message);
             }
         }
     }

@@ -95,7 +95,7 @@ namespace Pelvera.SPListX.Exporting {
                             index++;
                         }
                     } catch (System.Exception timestampError) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqc(), timestampError.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqc(), timestampError.Message);
                     }
                     remaining = 0;
                     processed = 0;
@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting {
                             ExportFolderItem(entry.Value, entry.Key, entry.Value.__na125081a0ea7a5c88b26f709(), listId);
                             jq.Add(entry.Key);
                         } catch (System.Exception error) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqd(), error.Message);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), error.Message);
                         }
                     }
                 } else if (!jq.Contains(folderPath)) {
@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting {
                             ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.__na125081a0ea7a5c88b26f709(), listId);
                             jq.Add(pendingEntry.Key);
                         } catch (System.Exception pendingError) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
                         }
                     }
                 }
@@ -252,7 +252,7 @@ namespace Pelvera.SPListX.Exporting {
                         } catch (System.Exception ex) {
                             succeeded = false;
                             errorMessage = ex.Message;
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
                         }
                     } finally {
                         // The status text has a set priority. A folder created here picks by item
@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting {
                         // the bg.apu() status unless empty top-level folders are enabled. Every
                         // other case falls back to a package status or the plain status.
                         if (succeeded) {
-                            bWxRE = 1;
+                            ResultNumber = 1;
                             // Reset so that a successful run still returns false. Callers in this
                             // part ignore the return value.
                             succeeded = false;
@@ -327,7 +327,7 @@ namespace Pelvera.SPListX.Exporting {
                     ls = 0d;
                 }
             } catch (System.Exception ex) {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqb(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqb(), ex.Message);
             }
             return succeeded;
         }
@@ -354,12 +354,12 @@ namespace Pelvera.SPListX.Exporting {
                             kr = bg.aov();
                             ks = bg.apt();
                             kt = currentList.__na125081a0ea7a5c88b26f709();
-                            E1WXf = string.Concat(currentList.__na125081a0ea7a5c88b26f709(), bg.җ());
+                            LoggedObjectPath = string.Concat(currentList.__na125081a0ea7a5c88b26f709(), bg.җ());
                             ku = folderPath;
                             lf = list.BYp5WZ();
                             OOkLy = 1;
-                            bWxRE = 0;
-                            xmw2z = "";
+                            ResultNumber = 0;
+                            ResultRemarks = "";
                             kw = "";
                             kx = "";
                             lc = bg.aek();
@@ -387,11 +387,11 @@ namespace Pelvera.SPListX.Exporting {
                 } catch (System.Exception ex) {
                     succeeded = false;
                     errorMessage = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
                 }
             } finally {
                 if (succeeded) {
-                    bWxRE = 1;
+                    ResultNumber = 1;
                     if (folderCreated) {
                         kx = bg.afp();
                         ld = "";
@@ -426,12 +426,12 @@ namespace Pelvera.SPListX.Exporting {
                         ls = 0d;
                     }
                 } else {
-                    // bWxRE of -1 marks a failed row. The error text is merged into xmw2z through
+                    // ResultNumber of -1 marks a failed row. The error text is merged into ResultRemarks through
                     // ou() and does not overwrite it.
-                    bWxRE = -1;
+                    ResultNumber = -1;
                     kx = bg.apw();
                     if (errorMessage != string.Empty) {
-                        xmw2z = ou(errorMessage, xmw2z);
+                        ResultRemarks = ou(errorMessage, ResultRemarks);
                     }
                 }
             }
@@ -483,7 +483,7 @@ namespace Pelvera.SPListX.Exporting {
                                 itemName = pj(closure.IKGNs.__n0e1977c003de40bf4804af25());
                                 ExportItemAndAttachments(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
                                 CZZm0Z(folderUrl);
-                                E1WXf = string.Concat(folderUrl, bg.җ());
+                                LoggedObjectPath = string.Concat(folderUrl, bg.җ());
                                 OOkLy = 1;
                                 lq = 0;
                                 lr = 0;
@@ -527,7 +527,7 @@ namespace Pelvera.SPListX.Exporting {
                 ListExporter.ListCollector<ListExporter.ae> itemRequest = null;
                 kr = bg.apj();
                 ks = bg.apk();
-                E1WXf = displayName;
+                LoggedObjectPath = displayName;
                 ku = folderPath;
                 Lrplb();
                 // A single item rule always means "export if satisfied", and this setting is
@@ -557,7 +557,7 @@ namespace Pelvera.SPListX.Exporting {
                         itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apl(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
                     }
                 } finally {
                     // Filter state is cleared after every request so it cannot leak into the next
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting {
                     ListExporter.ListCollector<ListExporter.ab> rootItemRequest = null;
                     kr = bg.apm();
                     ks = bg.brf();
-                    E1WXf = displayName;
+                    LoggedObjectPath = displayName;
                     ku = folderPath;
                     Lrplb();
                     if (hw.ItemMetadataRules.Count == 1) {
@@ -599,9 +599,9 @@ namespace Pelvera.SPListX.Exporting {
                             rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                             hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         }
                     } finally {
                         rootItemRequest = null;
@@ -623,7 +623,7 @@ namespace Pelvera.SPListX.Exporting {
                 ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler> folderRequest = null;
                 kr = bg.apo();
                 ks = bg.app();
-                E1WXf = displayName;
+                LoggedObjectPath = displayName;
                 ku = folderPath;
                 Lrplb();
                 // This check reads the folder rule count, and what it changes is the folder
@@ -649,9 +649,9 @@ namespace Pelvera.SPListX.Exporting {
                         folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     } catch (System.Exception ex) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     }
                 } finally {
                     folderRequest = null;

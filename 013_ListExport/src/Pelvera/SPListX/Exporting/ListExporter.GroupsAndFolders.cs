@@ -109,7 +109,7 @@ namespace Pelvera.SPListX.Exporting
                                 catch (Exception ex)
                                 {
                                     membersWritten = false;
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                                 }
                             }
                         }
@@ -148,7 +148,7 @@ namespace Pelvera.SPListX.Exporting
                             catch (Exception ex)
                             {
                                 ha.Add(groupName);
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                             }
                         }
                     }
@@ -159,7 +159,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                 }
             }
             finally
@@ -192,7 +192,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     hasSubFolders = folderCount > 0;
                     hasItems = itemCount > 0;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.__na125081a0ea7a5c88b26f709(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.__na125081a0ea7a5c88b26f709(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
                     properties = null;
                 }
             }
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 hasItems = true;
                 hasSubFolders = true;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.xb(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.xb(), ex.Message);
             }
         }
 
@@ -281,12 +281,12 @@ namespace Pelvera.SPListX.Exporting
                     dw = b.ar.vq();
                     dx = b.ar.vr();
                     dy = folder.__na125081a0ea7a5c88b26f709();
-                    E1WXf = folderTitle + b.ar.vp();
+                    LoggedObjectPath = folderTitle + b.ar.vp();
                     dz = targetPath;
                     ek = folder.BYp5WZ();
                     OOkLy = 1;
-                    bWxRE = 0;
-                    xmw2z = "";
+                    ResultNumber = 0;
+                    ResultRemarks = "";
                     eb = "";
                     ec = "";
                     eh = b.ar.Ѕ();
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                         listFileName = kg(folder.__n0e1977c003de40bf4804af25());
                                         ExportItemAndAttachments(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
                                         CZZm0Z(folderTitle);
-                                        E1WXf = folderTitle + b.ar.vp();
+                                        LoggedObjectPath = folderTitle + b.ar.vp();
                                         OOkLy = 1;
                                         ev = 0;
                                         ew = 0;
@@ -372,13 +372,13 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         success = false;
                                         errorMessage = ex.Message;
-                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
                                     }
                                     finally
                                     {
                                         if (success)
                                         {
-                                            bWxRE = 1;
+                                            ResultNumber = 1;
                                             success = false;
                                             if (folderCreated)
                                             {
@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 if (listItem != null && listItem.__n7833a596e91f83b1fc5ecb62() && !exportItemFolder)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
                                     return false;
                                 }
                                 try
@@ -458,12 +458,12 @@ namespace Pelvera.SPListX.Exporting
                                             dw = b.ar.vq();
                                             dx = b.ar.wc();
                                             dy = folder.__na125081a0ea7a5c88b26f709();
-                                            E1WXf = folderTitle + b.ar.vp();
+                                            LoggedObjectPath = folderTitle + b.ar.vp();
                                             dz = targetPath;
                                             ek = listItem.BYp5WZ();
                                             OOkLy = 1;
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
                                             eb = "";
                                             ec = "";
                                             eh = b.ar.Ѕ();
@@ -493,13 +493,13 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     success = false;
                                     errorMessage = ex.Message;
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
                                 }
                                 finally
                                 {
                                     if (success)
                                     {
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         if (folderCreated)
                                         {
                                             ec = b.ar.vv();
@@ -544,11 +544,11 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        bWxRE = -1;
+                                        ResultNumber = -1;
                                         ec = b.ar.wd();
                                         if (errorMessage != string.Empty)
                                         {
-                                            xmw2z = jr(errorMessage, xmw2z);
+                                            ResultRemarks = jr(errorMessage, ResultRemarks);
                                         }
                                     }
                                 }
@@ -559,14 +559,14 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     folderProcessed = true;
                                     ec = b.ar.we();
-                                    xmw2z = jr(b.ar.wf(), ib);
-                                    bWxRE = -4;
+                                    ResultRemarks = jr(b.ar.wf(), ib);
+                                    ResultNumber = -4;
                                     eo = b.ar.wg() + folder.GetList().__na125081a0ea7a5c88b26f709() + b.ar.wh();
                                     fb = 0;
                                 }
                                 if (string.IsNullOrEmpty(ec))
                                 {
-                                    bWxRE = 0;
+                                    ResultNumber = 0;
                                     dz = "";
                                     ec = b.ar.wi();
                                 }
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception ex)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vt(), b.ar.vu(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), ex.Message);
                     }
                     finally
                     {
@@ -594,14 +594,14 @@ namespace Pelvera.SPListX.Exporting
                             itemRequest = null;
                             dw = b.ar.wj();
                             dx = b.ar.wk();
-                            E1WXf = folderTitle;
+                            LoggedObjectPath = folderTitle;
                             dz = targetPath;
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
                             {
                                 wknLd(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog("", b.ar.wl(), clImz);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wl(), clImz);
                             }
                             try
                             {
@@ -612,7 +612,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 catch (Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wm(), ex.Message);
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wm(), ex.Message);
                                 }
                             }
                             finally
@@ -633,14 +633,14 @@ namespace Pelvera.SPListX.Exporting
                             alternateItemRequest = null;
                             dw = b.ar.wn();
                             dx = b.ar.wo();
-                            E1WXf = folderTitle;
+                            LoggedObjectPath = folderTitle;
                             dz = targetPath;
                             Lrplb();
                             if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
                             {
                                 wknLd(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog("", b.ar.wp(), clImz);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wp(), clImz);
                             }
                             try
                             {
@@ -651,11 +651,11 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                             }
                             finally
@@ -678,14 +678,14 @@ namespace Pelvera.SPListX.Exporting
                         folderRequest = null;
                         dw = b.ar.wr();
                         dx = b.ar.ws();
-                        E1WXf = folderTitle;
+                        LoggedObjectPath = folderTitle;
                         dz = targetPath;
                         Lrplb();
                         if (fz.FolderRuleSettings.ApplyExportCondition && fz.FolderMetadataRules.Count > 0 && fz.FolderRuleSettings.ExportIfRuleSatisfied)
                         {
                             wknLd(fz.FolderMetadataRules, hv);
                             hx = !string.IsNullOrEmpty(clImz);
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog("", b.ar.wt(), clImz);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wt(), clImz);
                         }
                         try
                         {
@@ -696,11 +696,11 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                         }
                         finally
@@ -716,7 +716,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             finally
@@ -733,7 +733,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             return true;

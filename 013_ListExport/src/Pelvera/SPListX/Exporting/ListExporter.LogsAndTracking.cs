@@ -51,14 +51,14 @@ namespace Pelvera.SPListX.Exporting
                     // the format string of bg.akk() in this exact order.
                     jy.WriteLine(
                         bg.akk(), IpAddress,
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
 
                     jy.Flush();
-                    // A negative bWxRE or a non-empty xmw2z marks the list as failed. That bumps
+                    // A negative ResultNumber or a non-empty ResultRemarks marks the list as failed. That bumps
                     // both counters, records the web request, refreshes the options row and calls
                     // sLX8l before the track row is saved.
-                    if (bWxRE < 0 || xmw2z != string.Empty)
+                    if (ResultNumber < 0 || ResultRemarks != string.Empty)
                     {
                         HFGYp++;
                         MUwWw++;
@@ -66,19 +66,19 @@ namespace Pelvera.SPListX.Exporting
                         TrackExportOptions();
                         sLX8l();
                     }
-                    // The track row is saved with an Incomplete result and a temporary xmw2z
-                    // value. xmw2z is then cleared and z9OHQ replaced, so the next list starts
+                    // The track row is saved with an Incomplete result and a temporary ResultRemarks
+                    // value. ResultRemarks is then cleared and errorNotes replaced, so the next list starts
                     // with an empty error and buffer.
                     mh = ExportResult.Incomplete;
-                    xmw2z = bg.akc();
+                    ResultRemarks = bg.akc();
                     SaveTrackFile();
-                    xmw2z = string.Empty;
-                    z9OHQ = new StringBuilder();
+                    ResultRemarks = string.Empty;
+                    errorNotes = new StringBuilder();
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akl(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akl(), ex.Message);
             }
         }
 
@@ -99,16 +99,16 @@ namespace Pelvera.SPListX.Exporting
                 {
                     jz.WriteLine(bg.akh(),
                     IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
-                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultNumber), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ResultRemarks),
                     TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx));
                     jz.Flush();
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akj(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akj(), ex.Message);
             }
         }
 
@@ -154,7 +154,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exx)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akg(), exx.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akg(), exx.Message);
             }
         }
 
@@ -175,14 +175,14 @@ namespace Pelvera.SPListX.Exporting
                 {
                     YPqf0Z.WriteLine(bg.ake(),
                         IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(QHQfc),
-                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(LoggedObjectPath), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt),
                         TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lk));
                     YPqf0Z.Flush();
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akf(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akf(), ex.Message);
             }
         }
 
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
             ir = Environment.UserDomainName + bg.acq() + Environment.UserName;
             try
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), bg.ajy(), ir);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.ajy(), ir);
 
                 // For the online provider a fixed value replaces the user identity; otherwise om
                 // resolves it from gg.
@@ -209,11 +209,11 @@ namespace Pelvera.SPListX.Exporting
                 else
                     ir = om(gg);
 
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), bg.aka(), ir);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.aka(), ir);
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.akb(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), ex.Message);
             }
             finally
             {
@@ -225,7 +225,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.akb(), bg.akd(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), bg.akd(), ex.Message);
                 }
             }
         }
@@ -255,7 +255,7 @@ namespace Pelvera.SPListX.Exporting
             lf = "";
             OOkLy = 1;
             mh = ExportResult.Incomplete;
-            xmw2z = "";
+            ResultRemarks = "";
             lj = "";
             kw = "";
             kx = "";
@@ -298,13 +298,13 @@ namespace Pelvera.SPListX.Exporting
                 // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (ZLQ3L == bg.aex())
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, LoggedObjectPath, path, currentStepPercent, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajw(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajw(), ex.Message);
             }
         }
         #region Model Properties
@@ -322,19 +322,19 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         private void CreateLogDataSet()
         {
-            // This builds one parent table, Q1G7D, keyed by the list identifier, with four child
+            // This builds one parent table, libraryTable, keyed by the list identifier, with four child
             // tables linked to it through nested relations.
             logDataSet = new DataSet(bg.ajb());
-            Q1G7D = new DataTable(bg.ψ());
-            Q1G7D.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajc(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajd(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.aje(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajf(), typeof(bool), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajg(), typeof(string), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajh(), typeof(string), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.aji(), typeof(int), "", MappingType.Attribute));
-            Q1G7D.Columns.Add(new DataColumn(bg.ajj(), typeof(bool), "", MappingType.Attribute));
+            libraryTable = new DataTable(bg.ψ());
+            libraryTable.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajc(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajd(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.aje(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajf(), typeof(bool), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajg(), typeof(string), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajh(), typeof(string), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.aji(), typeof(int), "", MappingType.Attribute));
+            libraryTable.Columns.Add(new DataColumn(bg.ajj(), typeof(bool), "", MappingType.Attribute));
             kj = new DataTable(bg.ajk());
             // The link column is Hidden, so it is not written as an attribute; the nesting in the
             // XML carries the link instead.
@@ -360,27 +360,27 @@ namespace Pelvera.SPListX.Exporting
             kk.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
             kk.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
-            logDataSet.Tables.Add(Q1G7D);
+            logDataSet.Tables.Add(libraryTable);
             logDataSet.Tables.Add(logColumnTable);
             logDataSet.Tables.Add(lOsF0Z);
             logDataSet.Tables.Add(kj);
             logDataSet.Tables.Add(kk);
             // The primary key is what lets AddListColumnInformation find an existing list row with
             // Rows.Find.
-            Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[bg.aan()] };
+            libraryTable.PrimaryKey = new DataColumn[] { libraryTable.Columns[bg.aan()] };
             // Passing true creates a foreign-key constraint, so a child row whose link value has
-            // no parent row in Q1G7D is rejected. Nested makes the child rows appear inside their
+            // no parent row in libraryTable is rejected. Nested makes the child rows appear inside their
             // parent element in the XML.
-            DataRelation relation = new DataRelation(bg.ajs(), Q1G7D.Columns[bg.aan()], logColumnTable.Columns[bg.ajl()], true);
+            DataRelation relation = new DataRelation(bg.ajs(), libraryTable.Columns[bg.aan()], logColumnTable.Columns[bg.ajl()], true);
             relation.Nested = true;
 
-            DataRelation relation1 = new DataRelation(bg.ajt(), Q1G7D.Columns[bg.aan()], lOsF0Z.Columns[bg.ajl()], true);
+            DataRelation relation1 = new DataRelation(bg.ajt(), libraryTable.Columns[bg.aan()], lOsF0Z.Columns[bg.ajl()], true);
             relation1.Nested = true;
 
-            DataRelation relation2 = new DataRelation(bg.aju(), Q1G7D.Columns[bg.aan()], kj.Columns[bg.ajl()], true);
+            DataRelation relation2 = new DataRelation(bg.aju(), libraryTable.Columns[bg.aan()], kj.Columns[bg.ajl()], true);
             relation2.Nested = true;
 
-            DataRelation relation3 = new DataRelation(bg.ajv(), Q1G7D.Columns[bg.aan()], kk.Columns[bg.ajl()], true);
+            DataRelation relation3 = new DataRelation(bg.ajv(), libraryTable.Columns[bg.aan()], kk.Columns[bg.ajl()], true);
             relation3.Nested = true;
 
             logDataSet.Relations.Add(relation);
@@ -399,13 +399,13 @@ namespace Pelvera.SPListX.Exporting
             // the parent row's values.
             try
             {
-                DataRow listRow = Q1G7D.Rows.Find(listViewFormatted.__na125081a0ea7a5c88b26f709());
+                DataRow listRow = libraryTable.Rows.Find(listViewFormatted.__na125081a0ea7a5c88b26f709());
                 if (listRow == null)
                 {
 
-                    // The values are positional and must match the column order of Q1G7D defined
+                    // The values are positional and must match the column order of libraryTable defined
                     // in CreateLogDataSet.
-                    Q1G7D.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
+                    libraryTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
                     if (!hw.Metadata.ExportMetadataColumns.Equals(ExportMetadataColumnsOptions.DontExport))
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 format = null;
@@ -435,12 +435,12 @@ namespace Pelvera.SPListX.Exporting
 
                     }
 
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
                     {
                         kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
                     }
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
 
                     if (hw.ListRuleSettings.ApplyExportCondition)
                     {
@@ -464,7 +464,7 @@ namespace Pelvera.SPListX.Exporting
 
                     }
                     // AcceptChanges marks all rows as unchanged after each list is added.
-                    Q1G7D.AcceptChanges();
+                    libraryTable.AcceptChanges();
                     logColumnTable.AcceptChanges();
                     lOsF0Z.AcceptChanges();
                     kj.AcceptChanges();
@@ -476,13 +476,13 @@ namespace Pelvera.SPListX.Exporting
                     // The array has seven values, so only the first seven columns are overwritten
                     // and the remaining columns keep their values.
                     listRow.ItemArray = new object[] { listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq };
-                    Q1G7D.AcceptChanges();
+                    libraryTable.AcceptChanges();
                     listRow = null;
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), ex.Message);
             }
         }
 
@@ -500,7 +500,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.aiv(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.aiv(), ex.Message);
             }
             finally
             {
@@ -522,7 +522,7 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         private void CreateTrackDataSet()
         {
-            // The track dataset holds two tables: kf for the export options and S7Jev for one row
+            // The track dataset holds two tables: kf for the export options and trackTable for one row
             // per tracked list.
             ke = new DataSet(bg.ahn());
             kf = new DataTable(bg.aho());
@@ -531,36 +531,36 @@ namespace Pelvera.SPListX.Exporting
             kf.Columns.Add(new DataColumn(bg.ahr(), typeof(string), "", MappingType.Attribute));
             kf.Columns.Add(new DataColumn(bg.ahs(), typeof(string), "", MappingType.Attribute));
             kf.Columns.Add(new DataColumn(bg.aht(), typeof(string), "", MappingType.Attribute));
-            S7Jev = new DataTable(bg.ahu());
-            S7Jev.Columns.Add(new DataColumn(bg.ahv(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahw(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahx(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahy(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ahz(), typeof(string), "", MappingType.Attribute));
+            trackTable = new DataTable(bg.ahu());
+            trackTable.Columns.Add(new DataColumn(bg.ahv(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahw(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahx(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahy(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ahz(), typeof(string), "", MappingType.Attribute));
             // This column holds a list object, so it is mapped as an element rather than an
             // attribute.
-            S7Jev.Columns.Add(new DataColumn(bg.aia(), typeof(List<ListViewInformation>), "", MappingType.Element));
-            S7Jev.Columns.Add(new DataColumn(bg.aib(), typeof(double), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aic(), typeof(double), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aid(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aie(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aif(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aig(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aih(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aii(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aij(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aik(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ail(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aim(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ain(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aio(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.aiq(), typeof(string), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.air(), typeof(int), "", MappingType.Attribute));
-            S7Jev.Columns.Add(new DataColumn(bg.ais(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aia(), typeof(List<ListViewInformation>), "", MappingType.Element));
+            trackTable.Columns.Add(new DataColumn(bg.aib(), typeof(double), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aic(), typeof(double), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aid(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aie(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aif(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aig(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aih(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aii(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aij(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aik(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ail(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aim(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ain(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aio(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.aiq(), typeof(string), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.air(), typeof(int), "", MappingType.Attribute));
+            trackTable.Columns.Add(new DataColumn(bg.ais(), typeof(string), "", MappingType.Attribute));
 
             ke.Tables.Add(kf);
-            ke.Tables.Add(S7Jev);
+            ke.Tables.Add(trackTable);
         }
 
         /// <summary>
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ahm(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahm(), ex.Message);
             }
         }
 
@@ -598,31 +598,31 @@ namespace Pelvera.SPListX.Exporting
             string tempSite = string.Empty;
             try
             {
-                // The site key comes from currentList when it exists, otherwise from KSsPu when ZLQ3L
+                // The site key comes from currentList when it exists, otherwise from ObjectUrl when ZLQ3L
                 // matches bg.aex(), otherwise empty.
                 if (currentList != null)
                     tempSite = currentList.__na125081a0ea7a5c88b26f709();
                 else if (ZLQ3L == bg.aex())
-                    tempSite = KSsPu;
+                    tempSite = ObjectUrl;
                 else
                     tempSite = "";
                 // A new track row is added when there is none yet or when the site differs from
                 // TBRI1Z, ignoring case; repeat saves for the same site overwrite that row.
                 if (ZKG82Z == null || string.Compare(tempSite, TBRI1Z, true) != 0)
                 {
-                    // The values are positional against the S7Jev columns, so their order must
+                    // The values are positional against the trackTable columns, so their order must
                     // follow CreateTrackDataSet.
-                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky);
+                    ZKG82Z = trackTable.Rows.Add(kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
-                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky};
+                    ZKG82Z.ItemArray = new object[] { kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky};
                 }
-                S7Jev.AcceptChanges();
+                trackTable.AcceptChanges();
                 ke.AcceptChanges();
                 // The whole dataset is rewritten on every save, so the file always reflects the
                 // latest state of every row.
@@ -635,7 +635,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ahl(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahl(), ex.Message);
             }
         }
 
@@ -651,7 +651,7 @@ namespace Pelvera.SPListX.Exporting
 
         public int UzRRZ
         {
-            set { bWxRE = value; }
+            set { ResultNumber = value; }
         }
 
         public string bqs

@@ -93,7 +93,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						// Any failure while choosing or opening the exporter is logged and
 						// swallowed, so the export continues without metadata.
-						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.aff(), caught.Message);
+						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aff(), caught.Message);
 					}
 				}
 			}
@@ -125,11 +125,11 @@ namespace Pelvera.SPListX.Exporting
 					}
 					// A value of 1 marks the row as written; the download code uses 1 for success
 					// and negative values for failures.
-					st.bWxRE = 1;
+					st.ResultNumber = 1;
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.aew(), caught.Message);
+					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aew(), caught.Message);
 				}
 			}
 

@@ -23,7 +23,7 @@ namespace Pelvera.SPListX.Exporting
     {
         /// <summary>
         /// Writes the built-in properties into the pending row, creating the row if needed. It does
-        /// nothing unless hd is set and XDP31 exists.
+        /// nothing unless hd is set and RuleConditionTable exists.
         /// </summary>
         private void nr(System.DateTime created, System.DateTime modified, double size, string name, string author, string extension, string baseName, string editor, string modifiedBy, string createdBy, string baseType, string template, bool isFolder, string siteUrl, double level, string listTitle, string listUrl, string contentType, string versionLabel, string itemId)
         {
@@ -33,11 +33,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
                         // The Date columns hold the local calendar day as short-date text. The
                         // columns next to them keep the full timestamp as it was passed in.
@@ -80,7 +80,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bfl(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfl(), ex.Message);
                 }
             }
         }
@@ -99,11 +99,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
@@ -232,7 +232,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -250,11 +250,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -377,11 +377,11 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (XDP31 != null)
+                    if (RuleConditionTable != null)
                     {
                         if (qFzLeZ == null)
                         {
-                            qFzLeZ = XDP31.NewRow();
+                            qFzLeZ = RuleConditionTable.NewRow();
                         }
 
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
@@ -487,7 +487,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -499,22 +499,22 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         private MetadataRuleValidationResult nt(out string error, string filter, string alternateFilter)
         {
-            // If XDP31 is null, nothing is evaluated and the result stays ErrorOccurred with an
+            // If RuleConditionTable is null, nothing is evaluated and the result stays ErrorOccurred with an
             // empty error text.
             MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
             error = "";
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
                 try
                 {
                     // Earlier rows are cleared first, so the filter only ever sees the object
                     // being checked now.
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                     if (qFzLeZ != null)
                     {
-                        // The row was built with XDP31.NewRow() and is not yet part of the table.
+                        // The row was built with RuleConditionTable.NewRow() and is not yet part of the table.
                         // It has to be added here before Select can see it.
-                        XDP31.Rows.Add(qFzLeZ);
+                        RuleConditionTable.Rows.Add(qFzLeZ);
                         qFzLeZ.AcceptChanges();
                     }
                     // An empty filter counts as satisfied. Note that a null filter is not equal to
@@ -526,11 +526,11 @@ namespace Pelvera.SPListX.Exporting
                         // pass the rule's matching alternate (hj, hk) or null.
                         if (qyHdm)
                         {
-                            rows = XDP31.Select(alternateFilter);
+                            rows = RuleConditionTable.Select(alternateFilter);
                         }
                         else
                         {
-                            rows = XDP31.Select(filter);
+                            rows = RuleConditionTable.Select(filter);
                         }
                         // The table holds at most the one pending row, so exactly one match means
                         // this object meets the rule. Zero matches, or no row at all, means it
@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting
                     // of it, so the caller can show it.
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     error = bg.bes() + ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bet(), ex.Message, he);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bet(), ex.Message, he);
                 }
             }
             return result;
@@ -617,7 +617,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.ber(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.ber(), ex.Message);
             }
             finally
             {
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.beq(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beq(), ex.Message);
             }
             finally
             {
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.bep(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bep(), ex.Message);
             }
             finally
             {
@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.beo(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beo(), ex.Message);
             }
             finally
             {
@@ -854,13 +854,13 @@ namespace Pelvera.SPListX.Exporting
                             startDate = endDate.AddDays(-6);
                             break;
                         default:
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.beg(), bg.beh());
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), bg.beh());
                             break;
                     }
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.beg(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinThisMonth)
@@ -873,7 +873,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bei(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bei(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastWeek)
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bej(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bej(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastMonth)
@@ -930,7 +930,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bek(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bek(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnToday)
@@ -943,7 +943,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bel(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bel(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnYesterday)
@@ -954,7 +954,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bem(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bem(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.LastOneWeek)
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ben(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ben(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.LastTwoWeek)
@@ -980,7 +980,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bri(), ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bri(), ex.Message);
                 }
             }
             rangeStart = startDate;
@@ -1010,7 +1010,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bee(), bg.bef(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bee(), bg.bef(), ex.Message);
             }
         }
 
@@ -1058,7 +1058,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.bed(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bed(), ex.Message);
             }
         }
     }

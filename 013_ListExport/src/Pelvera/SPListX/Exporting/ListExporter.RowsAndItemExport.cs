@@ -213,7 +213,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (Exception ex)
                 {
                     this.gl = ex.Message;
-                    Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agr(), this.fz.Metadata.MetadataFileExportPath, ex.Message });
+                    Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agr(), this.fz.Metadata.MetadataFileExportPath, ex.Message });
                 }
 
             }
@@ -271,7 +271,7 @@ namespace Pelvera.SPListX.Exporting
            {
                // Failures are only logged, and a site row may already be written when the list row
                // fails.
-               Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agk(), ex.Message);
+               Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agk(), ex.Message);
            }
        }
        //loadOffsetMetaInformation
@@ -303,7 +303,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (Exception ex)
                         {
                             this.OpPMz = 1;
-                            Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agi(), ex.Message);
+                            Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agi(), ex.Message);
                         }
                         result = true;
                     }
@@ -319,7 +319,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agj(), ex.Message);
+                Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agj(), ex.Message);
             }
             return result;
         }
@@ -386,26 +386,26 @@ namespace Pelvera.SPListX.Exporting
                }
                catch (Exception ex)
                {
-                   Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agg(), ex.Message });
+                   Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), new object[] { b.ar.agg(), ex.Message });
                }
                finally
                {
                    // This sits in finally, so it runs even if building gb failed. A non-empty ej
-                   // is reported as a list-level row with OOkLy and bWxRE at 1.
+                   // is reported as a list-level row with OOkLy and ResultNumber at 1.
                    if(!String.IsNullOrEmpty(this.ej))
                    {
                        this.ek = p_list.BYp5WZ();
                         this.OOkLy = 1;
                        this.dy = p_list.__na125081a0ea7a5c88b26f709();
-                       this.E1WXf = p_list.__na125081a0ea7a5c88b26f709();
-                       this.bWxRE = 1;
-                      this.xmw2z = this.ej;
+                       this.LoggedObjectPath = p_list.__na125081a0ea7a5c88b26f709();
+                       this.ResultNumber = 1;
+                      this.ResultRemarks = this.ej;
                        this.eo = string.Concat(b.ar.agh(), p_list.__na125081a0ea7a5c88b26f709(), b.ar.љ());
                        this.it();
-                       // xmw2z is set again after it() so kl is given ej whatever it() left in the
+                       // ResultRemarks is set again after it() so kl is given ej whatever it() left in the
                        // field.
-                       this.xmw2z = this.ej;
-                       this.kl(this.E1WXf, this.dz, 0d, 0d, 0d, 0d);
+                       this.ResultRemarks = this.ej;
+                       this.kl(this.LoggedObjectPath, this.dz, 0d, 0d, 0d, 0d);
                    }
                }
            }
@@ -487,7 +487,7 @@ namespace Pelvera.SPListX.Exporting
            }
            catch (Exception ex)
            {
-               Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agc(), ex.Message);
+               Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agc(), ex.Message);
            }
            return t_requestHeader.ToString();
        }
@@ -504,7 +504,7 @@ namespace Pelvera.SPListX.Exporting
            }
            catch (Exception ex)
            {
-               Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.afw(), new object[] { p_encodedValue, ex.Message });
+               Log.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.afw(), new object[] { p_encodedValue, ex.Message });
                try
                {
                    t_FileDirRef = System.Web.HttpUtility.UrlDecode(p_encodedValue);
@@ -565,15 +565,15 @@ namespace Pelvera.SPListX.Exporting
                     this.ev++;
                     this.dw = b.ar.afp();
                     this.dx = (this.fz.FileOptions.ExportPhysicalFile) ? b.ar.afq() : b.ar.aff();
-                    this.E1WXf = t_ItemSPListX.__na125081a0ea7a5c88b26f709();
+                    this.LoggedObjectPath = t_ItemSPListX.__na125081a0ea7a5c88b26f709();
                     this.dy = t_ItemSPListX.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
                     // exportedFileName is still empty here, and Path.Combine with an empty second
                     // part returns the first, so dz is the item folder itself.
                     this.dz = Path.Combine(p_itemExportPath, exportedFileName);
                     this.ek = t_ItemSPListX.BYp5WZ();
                     this.OOkLy = 0;
-                    this.bWxRE = 0;
-                    this.xmw2z = "";
+                    this.ResultNumber = 0;
+                    this.ResultRemarks = "";
                     this.eo = "";
                     this.eb = "";
                     this.ec = "";
@@ -624,8 +624,8 @@ namespace Pelvera.SPListX.Exporting
                                             t_ModifiedTimeVersion = t_versionItemSPListX.zer9I().__nd0fc033fe0615cbd05cb88c8();
                                             // Status fields are cleared so each reported version
                                             // row starts without the previous version's values.
-                                            this.bWxRE = 0;
-                                            this.xmw2z = "";
+                                            this.ResultNumber = 0;
+                                            this.ResultRemarks = "";
                                             this.eo = "";
                                             this.eb = "";
                                             this.ec = "";
@@ -698,7 +698,7 @@ namespace Pelvera.SPListX.Exporting
                                                     else
                                                     {
                                                         fh++;
-                                                        this.bWxRE = 2;
+                                                        this.ResultNumber = 2;
                                                         this.ec = b.ar.afm();
                                                     }
                                                 }
@@ -717,10 +717,10 @@ namespace Pelvera.SPListX.Exporting
                                         else
                                         {
                                             this.gu = true;
-                                            this.bWxRE = -7;
-                                            this.xmw2z = b.ar.afr();
+                                            this.ResultNumber = -7;
+                                            this.ResultRemarks = b.ar.afr();
                                             this.ec = b.ar.afn();
-                                            Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afs(), b.ar.afr());
+                                            Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afs(), b.ar.afr());
                                             return;
                                         }
                                     }
@@ -729,7 +729,7 @@ namespace Pelvera.SPListX.Exporting
                                         // A failure in one version is logged and the loop goes on
                                         // to the next. The finally still reports it when gu was
                                         // set.
-                                        Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afs(), ex.Message);
+                                        Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afs(), ex.Message);
                                     }
                                     finally
                                     {
@@ -745,8 +745,8 @@ namespace Pelvera.SPListX.Exporting
                         }
                         // Cleared again so the latest version's row does not inherit the last
                         // version's values.
-                        this.bWxRE = 0;
-                        this.xmw2z = "";
+                        this.ResultNumber = 0;
+                        this.ResultRemarks = "";
                         this.eb = "";
                         this.eo = "";
                         this.ec = "";
@@ -826,8 +826,8 @@ namespace Pelvera.SPListX.Exporting
                                         // change to a folder or naming rule in one place needs the
                                         // same change in the other.
                                         this.kh(t_ItemSPListX.GetList(), t_ItemSPListX.GetListItemProperties(), t_ItemSPListX.__n90d944290d5a871ef9c998ce(), t_ItemSPListX.__na125081a0ea7a5c88b26f709(), latestFilePath, p_uniqueId, true);
-                                        // kj runs only when kh leaves bWxRE at 1.
-                                        if (this.bWxRE == 1)
+                                        // kj runs only when kh leaves ResultNumber at 1.
+                                        if (this.ResultNumber == 1)
                                             this.kj(t_ItemSPListX.__na125081a0ea7a5c88b26f709(), this.ef, this.df);
                                         this.ew += 1;
                                     }
@@ -855,7 +855,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (Exception ex)
                             {
-                                Log.eWkNW().WriteToLog(b.ar.us(), b.ar.aft(), ex.Message);
+                                Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aft(), ex.Message);
                             }
 
                         }
@@ -867,9 +867,9 @@ namespace Pelvera.SPListX.Exporting
                         if (!string.IsNullOrEmpty(this.ib))
                         {
                             isRevert = false;
-                            this.bWxRE = -4;
+                            this.ResultNumber = -4;
                             this.ec = b.ar.afg();
-                            this.xmw2z = this.ib;
+                            this.ResultRemarks = this.ib;
                         }
                         else
                         {
@@ -884,10 +884,10 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    this.bWxRE = -7;
-                    this.xmw2z = ex.Message;
+                    this.ResultNumber = -7;
+                    this.ResultRemarks = ex.Message;
                     this.ec = b.ar.afn();
-                    Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afu(), ex.Message);
+                    Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afu(), ex.Message);
                 }
                 finally
                 {
@@ -904,10 +904,10 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                this.bWxRE = -7;
-                this.xmw2z = ex.Message;
+                this.ResultNumber = -7;
+                this.ResultRemarks = ex.Message;
                 this.ec = b.ar.afn();
-                Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afv(), ex.Message);
+                Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afv(), ex.Message);
             }
             finally
             {
@@ -928,7 +928,7 @@ namespace Pelvera.SPListX.Exporting
                 if (this.gu)
                 {
                     this.it();
-                    this.kl(this.E1WXf, this.dz, 1d, 1d, 0d, 0d);
+                    this.kl(this.LoggedObjectPath, this.dz, 1d, 1d, 0d, 0d);
                 }
                 Lrplb();
                 this.gt = DateTime.Now;
@@ -992,7 +992,7 @@ namespace Pelvera.SPListX.Exporting
                    else
                    {
                        fh += 1;
-                       bWxRE = 2;
+                       ResultNumber = 2;
                        this.ec = b.ar.afm();
                    }
                }
@@ -1004,10 +1004,10 @@ namespace Pelvera.SPListX.Exporting
            catch (Exception ex)
            {
                result = false;
-               bWxRE = -7;
-               xmw2z = ex.Message;
+               ResultNumber = -7;
+               ResultRemarks = ex.Message;
                ec = b.ar.afn();
-               Log.eWkNW().WriteToLog(b.ar.us(), b.ar.afo(), ex.Message);
+               Log.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.afo(), ex.Message);
            }
            return result;
        }

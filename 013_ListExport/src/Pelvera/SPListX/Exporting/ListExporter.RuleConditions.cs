@@ -194,7 +194,7 @@ namespace Pelvera.SPListX.Exporting
                                 // incompatible field type.
                                 umLokZ = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhl(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
 
                                 break;
                             }
@@ -226,7 +226,7 @@ namespace Pelvera.SPListX.Exporting
                                 hl = bg.bhi() + missingFields + bg.bhn();
                                 lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhl(), hl);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), hl);
                         }
 
 
@@ -240,7 +240,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception ex)
             {
                 umLokZ = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
             }
         }
         /// <summary>
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 umLokZ = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhh(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
                                 break;
                             }
                         }
@@ -433,7 +433,7 @@ namespace Pelvera.SPListX.Exporting
                                 hl = bg.bhi() +  missingFields + bg.bhj();
                                 lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhh(), hl);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), hl);
                         }
                     }
                     // hg is rebuilt after every rule, so a rule that throws leaves the earlier
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception ex)
             {
                 umLokZ = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
             }
         }
 
@@ -543,13 +543,13 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception ex)
             {
                 isMatch = false;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bgi(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bgi(), ex.Message);
             }
             return isMatch;
         }
         
         /// <summary>
-        /// Deletes the previous qFzLeZ and empties XDP31 without rebuilding the query text.
+        /// Deletes the previous qFzLeZ and empties RuleConditionTable without rebuilding the query text.
         /// </summary>
         void pXiaR()
         {
@@ -558,15 +558,15 @@ namespace Pelvera.SPListX.Exporting
                 qFzLeZ.Delete();
                 qFzLeZ = null;
             }
-            if (XDP31 != null)
+            if (RuleConditionTable != null)
             {
-                XDP31.Rows.Clear();
+                RuleConditionTable.Rows.Clear();
             }
         }
 
         /// <summary>
         /// Copies hg into hj and replaces each date placeholder with a condition based on source's
-        /// previous export. qFzLeZ and XDP31 are cleared first so no earlier result is mixed with
+        /// previous export. qFzLeZ and RuleConditionTable are cleared first so no earlier result is mixed with
         /// the new one. qyHdm is set when any placeholder was present.
         /// </summary>
         private void pXiaR(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a source)
@@ -581,9 +581,9 @@ namespace Pelvera.SPListX.Exporting
                     qFzLeZ.Delete();
                     qFzLeZ = null;
                 }
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                 }               
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfv()))
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bgc(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bgc(), ex.Message);
             }
         }
 
@@ -715,9 +715,9 @@ namespace Pelvera.SPListX.Exporting
                     qFzLeZ.Delete();
                     qFzLeZ = null;
                 }
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                 }
                 hj = hg.ToString();
                 if (hj.Contains(bg.bfm()))
@@ -812,7 +812,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bfu(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfu(), ex.Message);
             }
         }
 
@@ -831,9 +831,9 @@ namespace Pelvera.SPListX.Exporting
                     qFzLeZ.Delete();
                     qFzLeZ = null;
                 }
-                if (XDP31 != null)
+                if (RuleConditionTable != null)
                 {
-                    XDP31.Rows.Clear();
+                    RuleConditionTable.Rows.Clear();
                 }
                 hk = hf.ToString();
                 if (hk.Contains(bg.bfm()))
@@ -920,7 +920,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.brj(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.brj(), ex.Message);
             }
         }
 

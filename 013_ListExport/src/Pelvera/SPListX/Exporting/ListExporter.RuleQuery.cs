@@ -113,12 +113,12 @@ namespace Pelvera.SPListX.Exporting
                     dm = be.ats();
                     dn = be.att();
                     dp = listItem.__na125081a0ea7a5c88b26f709();
-                    E1WXf = tempList + be.afq();
+                    LoggedObjectPath = tempList + be.afq();
                     dq = saveDirectory;
                     eb = listItem.BYp5WZ();
                     OOkLy = 1;
-                    bWxRE = 0;
-                    xmw2z = "";
+                    ResultNumber = 0;
+                    ResultRemarks = "";
                     ds = "";
                     dt = "";
                     dy = be.ґ();
@@ -192,7 +192,7 @@ namespace Pelvera.SPListX.Exporting
                                         ExportItemAndAttachments(saveDirectory, folderPath, 1, listItem.__n0e1977c003de40bf4804af25(), true, id);
                                         CZZm0Z(tempList);
 
-                                        E1WXf = tempList + be.afq();
+                                        LoggedObjectPath = tempList + be.afq();
                                         OOkLy = 1;
                                         em = 0;
                                         en = 0;
@@ -255,13 +255,13 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         status = false;
                                         exceptionMessage = exc.Message;
-                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.atv(), be.atw(), exceptionMessage);
+                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
                                     }
                                     finally
                                     {
                                         if (status)
                                         {
-                                            bWxRE = 1;
+                                            ResultNumber = 1;
                                             // status is reset to false right after use. The
                                             // subfolder try below sets it again, so the check
                                             // before content import sees only that block's
@@ -376,7 +376,7 @@ namespace Pelvera.SPListX.Exporting
                                 // and may stamp dates on saveDirectory.
                                 if (listItemHasFolderStructureInformationFlag != null && listItemHasFolderStructureInformationFlag.__n7833a596e91f83b1fc5ecb62() && (!isViewItemsExport))
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.aub(), be.als(), string.Format(be.auc(), listItemHasFolderStructureInformationFlag.BYp5WZ()));
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.aub(), be.als(), string.Format(be.auc(), listItemHasFolderStructureInformationFlag.BYp5WZ()));
                                     return false;
                                 }
 
@@ -403,12 +403,12 @@ namespace Pelvera.SPListX.Exporting
                                             dm = be.ats();
                                             dn = be.aud();
                                             dp = listItem.__na125081a0ea7a5c88b26f709();
-                                            E1WXf = tempList + be.afq();
+                                            LoggedObjectPath = tempList + be.afq();
                                             dq = saveDirectory;
                                             eb = listItemHasFolderStructureInformationFlag.BYp5WZ();
                                             OOkLy = 1;
-                                            bWxRE = 0;
-                                            xmw2z = "";
+                                            ResultNumber = 0;
+                                            ResultRemarks = "";
                                             ds = "";
                                             dt = "";
                                             dy = be.ґ();
@@ -445,13 +445,13 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     status = false;
                                     exceptionMessage = exc.Message;
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.atv(), be.atw(), exceptionMessage);
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
                                 }
                                 finally
                                 {
                                     if (status)
                                     {
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
 
                                         if (isFileExceptionOccurred)
                                         {
@@ -502,12 +502,12 @@ namespace Pelvera.SPListX.Exporting
                                     else
                                     {
                                         // -1 marks a failed folder step. The message is merged
-                                        // into xmw2z only when an exception text was captured.
-                                        bWxRE = -1;
+                                        // into ResultRemarks only when an exception text was captured.
+                                        ResultNumber = -1;
                                         dt = be.arx();
                                         if (exceptionMessage != String.Empty)
                                         {
-                                            xmw2z = mr(exceptionMessage, xmw2z);
+                                            ResultRemarks = mr(exceptionMessage, ResultRemarks);
                                         }
                                     }
                                 }
@@ -531,10 +531,10 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     fileCreationReponse = true;
                                     dt = be.aue();
-                                    xmw2z = mr(be.auf(), gd);
+                                    ResultRemarks = mr(be.auf(), gd);
                                     // -4 marks an item skipped because of gd. es is cleared along
                                     // with it.
-                                    bWxRE = -4;
+                                    ResultNumber = -4;
                                     ef = be.aug() + listItem.GetList().__na125081a0ea7a5c88b26f709() + be.auh();
                                     es = 0;
                                 }
@@ -553,7 +553,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        bWxRE = 0;
+                                        ResultNumber = 0;
                                         dq = "";
                                         dt = be.aqp();
                                     }
@@ -570,7 +570,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception exc)
                     {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.atv(), be.atw(), exc.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exc.Message);
                     }
                     finally
                     {
@@ -600,7 +600,7 @@ namespace Pelvera.SPListX.Exporting
                             ListCollector<t> itemsRequest = null;
                             dm = be.auj();
                             dn = be.auk();
-                            E1WXf = tempList;
+                            LoggedObjectPath = tempList;
                             dq = saveDirectory;
                             Lrplb();
                             // With exactly one item rule, ExportIfRuleSatisfied is forced on in
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (Exception exc)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aul(), exc.Message);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aul(), exc.Message);
                             }
                             finally
                             {
@@ -669,7 +669,7 @@ namespace Pelvera.SPListX.Exporting
                             ListCollector<p> userItemsRequest = null;
                             dm = be.aum();
                             dn = be.aun();
-                            E1WXf = tempList;
+                            LoggedObjectPath = tempList;
                             dq = saveDirectory;
                             Lrplb();
                             if (hc.ItemMetadataRules.Count == 1)
@@ -708,11 +708,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             finally
                             {
@@ -740,7 +740,7 @@ namespace Pelvera.SPListX.Exporting
                         ListCollector<FilesAndFoldersHandler> foldersRequest = null;
                         dm = be.aup();
                         dn = be.auq();
-                        E1WXf = tempList;
+                        LoggedObjectPath = tempList;
                         dq = saveDirectory;
                         Lrplb();
                         if (hc.FolderMetadataRules.Count == 1)
@@ -781,11 +781,11 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         finally
                         {
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
             finally
@@ -826,7 +826,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
 
@@ -1009,7 +1009,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.atr(), exc.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.atr(), exc.Message);
             }
         }
 
@@ -1084,7 +1084,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.akj(), be.atj(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.akj(), be.atj(), ex.Message);
             }
             return expandedRules;
         }
@@ -1104,7 +1104,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.akj(), be.atf(), exc.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.akj(), be.atf(), exc.Message);
             }
             return DateTime.MinValue;
         }

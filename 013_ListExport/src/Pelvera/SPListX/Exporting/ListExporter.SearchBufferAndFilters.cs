@@ -38,7 +38,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else if (ZLQ3L == b.ar.bam())
                 {
-                    stringFieldValue = KSsPu;
+                    stringFieldValue = ObjectUrl;
                 }
                 else
                 {
@@ -55,9 +55,9 @@ namespace Pelvera.SPListX.Exporting
                     // The column order of this array must match the columns of the tracking table
                     // exactly; adding or moving a field here without changing the table schema
                     // makes Rows.Add throw, and the catch below would hide it.
-                    ZKG82Z = S7Jev.Rows.Add(new object[]{dv, E1WXf.ToLower(), dz,
+                    ZKG82Z = trackTable.Rows.Add(new object[]{dv, LoggedObjectPath.ToLower(), dz,
                         stringFieldValue, writtenFileName, en, SYKVk, eu, handledItemCount, ez, fa, fb, fc, fd,
-                        NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,xmw2z,fl,ed});
+                        NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,ResultRemarks,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
                     // instead of adding another.
                     TBRI1Z = stringFieldValue;
@@ -68,13 +68,13 @@ namespace Pelvera.SPListX.Exporting
                     // Replacing ItemArray rewrites every column of the existing row, so the values
                     // in this array must stay in the same order as the ones used by Rows.Add
                     // above.
-                    ZKG82Z.ItemArray = new object[]{dv, E1WXf.ToLower(), dz,
+                    ZKG82Z.ItemArray = new object[]{dv, LoggedObjectPath.ToLower(), dz,
                     stringFieldValue, writtenFileName, en, SYKVk, eu, handledItemCount, ez, fa, fb,
-                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,xmw2z,fl,ed};
+                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,ResultRemarks,fl,ed};
                 }
                 // Accepting changes on both the table and its data set before writing means the
                 // XML holds only current values, with no row-state or before-image entries.
-                S7Jev.AcceptChanges();
+                trackTable.AcceptChanges();
                 di.AcceptChanges();
 
                 #region FileMode.Append work around
@@ -97,12 +97,12 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.us(), b.ar.akc(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.akc(), exc.Message);
             }
         }
 
         public string azu { set { dw = value; } }
-        public int UzRRZ { set { bWxRE = value; } }
+        public int UzRRZ { set { ResultNumber = value; } }
         /// <summary>
         /// Sets the Site Name
         /// </summary>
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
             _eventSource = new __na963f81adc3205f5338c655e.ExportEventSource();
             TBRI1Z = string.Empty;
             dq = string.Empty;
-            E1WXf = b.ar.aab();
+            LoggedObjectPath = b.ar.aab();
             ed = string.Empty;
             ee = string.Empty;
             el = true;
@@ -235,7 +235,7 @@ namespace Pelvera.SPListX.Exporting
             hw = string.Empty;
             clImz = string.Empty;
             ib = b.ar.aab();
-            ooBIY = new DataTable();
+            ImportedMetadataTable = new DataTable();
             umLokZ = true;
             // The REST search service is the default; in search mode, items are queried only when
             // sEMdWZ is something other than REST. A REST setting is reported with status -900
@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajy(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajy(), exc.Message);
             }
         }
 
@@ -432,7 +432,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception exc)
                     {
-                        Logger.eWkNW().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
+                        Logger.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
                         searchResultRow = null;
                     }
 
@@ -458,20 +458,20 @@ namespace Pelvera.SPListX.Exporting
                             ga.Columns.Clear();
                         }
 
-                        KSsPu = (DBNull.Value.Equals(searchResultRow[b.ar.vj()])) ? string.Empty : searchResultRow[b.ar.vj()].ToString();
+                        ObjectUrl = (DBNull.Value.Equals(searchResultRow[b.ar.vj()])) ? string.Empty : searchResultRow[b.ar.vj()].ToString();
 
                         // Everything from the last occurrence of the aiq marker onward is cut off
                         // the path.
-                        if (KSsPu.Contains(b.ar.aiq()))
+                        if (ObjectUrl.Contains(b.ar.aiq()))
                         {
-                            KSsPu = KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.aiq()));
+                            ObjectUrl = ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.aiq()));
                         }
 
-                        KSsPu = js(KSsPu);
+                        ObjectUrl = js(ObjectUrl);
                         // Trailing slashes are removed and backslashes become forward slashes, so
                         // later string compares and EndsWith checks see one URL form.
-                        KSsPu = KSsPu.TrimEnd(new char[] { '/' });
-                        KSsPu = KSsPu.Replace('\\', '/');
+                        ObjectUrl = ObjectUrl.TrimEnd(new char[] { '/' });
+                        ObjectUrl = ObjectUrl.Replace('\\', '/');
 
                         if (fz.FileOptions.ExportPhysicalFile)
                         {
@@ -496,24 +496,24 @@ namespace Pelvera.SPListX.Exporting
                             // path is also cut back to its last vp separator, so it names the
                             // containing object rather than the page. A path with no matching
                             // suffix is kept whole and gets the aim template.
-                            if (KSsPu.EndsWith(b.ar.aex()))
+                            if (ObjectUrl.EndsWith(b.ar.aex()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.aip();
                             }
-                            else if (KSsPu.EndsWith(b.ar.aje()))
+                            else if (ObjectUrl.EndsWith(b.ar.aje()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.aim();
                             }
-                            else if (KSsPu.EndsWith(b.ar.ajf()))
+                            else if (ObjectUrl.EndsWith(b.ar.ajf()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.ain();
                             }
-                            else if (KSsPu.EndsWith(b.ar.ф()))
+                            else if (ObjectUrl.EndsWith(b.ar.ф()))
                             {
-                                KSsPu = js(KSsPu.Substring(0, KSsPu.LastIndexOf(b.ar.vp())));
+                                ObjectUrl = js(ObjectUrl.Substring(0, ObjectUrl.LastIndexOf(b.ar.vp())));
                                 webTemplate = b.ar.aio();
                             }
                             else
@@ -524,22 +524,22 @@ namespace Pelvera.SPListX.Exporting
 
                         GTCDfZ(webTemplate);
 
-                        E1WXf = KSsPu;
-                        dy = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
+                        dy = ObjectUrl;
                         dz = gc;
                         eh = b.ar.Ѕ();
                         ei = b.ar.Ѕ();
-                        xmw2z = string.Empty;
+                        ResultRemarks = string.Empty;
                         eb = string.Empty;
                         ec = string.Empty;
-                        bWxRE = 0;
+                        ResultNumber = 0;
                         Lrplb();
 
                         // A row with an empty path is not exported. Decrementing the counter,
                         // which the continue then increments again, keeps the item budget at fn,
                         // while iResultIndex still moves on to the next row. DBNull.Value.Equals
                         // on a string is always false, so only the empty comparison matters.
-                        if (DBNull.Value.Equals(KSsPu) || KSsPu == b.ar.aab())
+                        if (DBNull.Value.Equals(ObjectUrl) || ObjectUrl == b.ar.aab())
                         {
                             iExportCounter--;
                             continue;
@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (Exception exc)
                             {
-                                Logger.eWkNW().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
+                                Logger.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ajb(), exc.Message);
                                 searchResultRow = null;
                             }
                         }
@@ -578,8 +578,8 @@ namespace Pelvera.SPListX.Exporting
                                     try
                                     {
                                         a.u.lDpGfZ(gc);
-                                        bWxRE = 1;
-                                        xmw2z = string.Empty;
+                                        ResultNumber = 1;
+                                        ResultRemarks = string.Empty;
                                         eb = string.Empty;
                                         ec = b.ar.vv();
                                         ei = b.ar.Ѕ();
@@ -587,17 +587,17 @@ namespace Pelvera.SPListX.Exporting
                                     catch (Exception exc)
                                     {
                                         flag = true;
-                                        Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.agr(), gc, exc.Message);
-                                        bWxRE = -2;
-                                        xmw2z = exc.Message;
+                                        Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.agr(), gc, exc.Message);
+                                        ResultNumber = -2;
+                                        ResultRemarks = exc.Message;
                                         ec = b.ar.wd();
                                     }
                                 }
                                 else
                                 {
                                     flag = true;
-                                    bWxRE = -2;
-                                    xmw2z = b.ar.aji();
+                                    ResultNumber = -2;
+                                    ResultRemarks = b.ar.aji();
                                     ec = b.ar.ajj();
                                     eo = b.ar.ajk();
                                 }
@@ -606,7 +606,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // The folder outcome is reported with zero counts whether creation
                                 // succeeded or failed.
-                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             }
 
                             if (flag)
@@ -648,15 +648,15 @@ namespace Pelvera.SPListX.Exporting
                                     if (!fz.Metadata.CreateUnavailableFolder)
                                     {
                                         flag = true;
-                                        bWxRE = -2;
-                                        xmw2z = b.ar.ajl();
+                                        ResultNumber = -2;
+                                        ResultRemarks = b.ar.ajl();
                                         ec = b.ar.ajm();
                                         eo = b.ar.ajn();
                                     }
 
                                     it();
 
-                                    kl(E1WXf, dz, 0, 0, 0, 0);
+                                    kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                 }
                             }
 
@@ -673,7 +673,7 @@ namespace Pelvera.SPListX.Exporting
                                 // Search mode applies the search rules to the item path, then runs
                                 // the query only when the search service is not REST and ig holds
                                 // no error.
-                                lv(fz.SearchRuleSettings, KSsPu);
+                                lv(fz.SearchRuleSettings, ObjectUrl);
                                 if (sEMdWZ != SearchServiceType.RestSearchService)
                                 {
                                     if (string.IsNullOrEmpty(ig))
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (fk == 0)
                                         {
                                             currentList = null;
-                                            bWxRE = 1;
+                                            ResultNumber = 1;
                                             string trackStatus = string.Empty;
                                             if (string.IsNullOrEmpty(ec))
                                             {
@@ -713,17 +713,17 @@ namespace Pelvera.SPListX.Exporting
                                             it();
                                             ec = trackStatus;
 
-                                            kn(E1WXf, dz, 0, 0, 0, 0);
+                                            kn(LoggedObjectPath, dz, 0, 0, 0, 0);
                                         }
                                         else if (!string.IsNullOrEmpty(QxJ9h))
                                         {
                                             ec = QxJ9h;
-                                            bWxRE = -800;
+                                            ResultNumber = -800;
                                             ja();
                                             SaveTrackingRow();
                                             it();
 
-                                            kl(E1WXf, dz, 0, 0, 0, 0);
+                                            kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                         }
                                         else if (fz.SearchRuleSettings.EnableSearchBuffering)
                                         {
@@ -762,49 +762,49 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else if (!string.IsNullOrEmpty(ig))
                                     {
-                                        bWxRE = -500;
-                                        xmw2z = ig;
+                                        ResultNumber = -500;
+                                        ResultRemarks = ig;
                                         ec = b.ar.ajq();
                                         fl = ExportResult.Incomplete;
                                         it();
 
-                                        kl(E1WXf, dz, 0, 0, 0, 0);
+                                        kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                     }
                                     else
                                     {
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         ec = b.ar.ajr();
                                         fl = ExportResult.Complete;
                                         eo = b.ar.acw();
                                         it();
 
-                                        kl(E1WXf, dz, 0, 0, 0, 0);
+                                        kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                     }
                                 }
                                 else if (!string.IsNullOrEmpty(ib) && sEMdWZ == SearchServiceType.FullTextsearchService)
                                 {
-                                    bWxRE = -101;
+                                    ResultNumber = -101;
                                     ec = b.ar.Θ();
-                                    xmw2z = b.ar.aab();
+                                    ResultRemarks = b.ar.aab();
                                 }
                                 else if (ih != null && ih.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Sp2010 && sEMdWZ == SearchServiceType.RestSearchService)
                                 {
-                                    bWxRE = -900;
+                                    ResultNumber = -900;
                                     ec = b.ar.ajs();
-                                    xmw2z = b.ar.ι();
+                                    ResultRemarks = b.ar.ι();
                                     eo = b.ar.acw();
                                     it();
 
-                                    kl(E1WXf, dz, 0, 0, 0, 0);
+                                    kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                 }
                                 else
                                 {
                                     ec = QxJ9h;
                                     eo = b.ar.acw();
-                                    bWxRE = -801;
+                                    ResultNumber = -801;
                                     it();
 
-                                    kl(E1WXf, dz, 0, 0, 0, 0);
+                                    kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                 }
                             }
                             else
@@ -813,14 +813,14 @@ namespace Pelvera.SPListX.Exporting
                                 // or when the path names something other than the current list and
                                 // is not under it. Items from the same list reuse the objects
                                 // loaded already.
-                                if (listName == string.Empty || (((string.Compare(listName, KSsPu, true,
+                                if (listName == string.Empty || (((string.Compare(listName, ObjectUrl, true,
                                     CultureInfo.InvariantCulture) != 0) &&
-                                    !TextUtilities.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(KSsPu.ToLower(), listName.ToLower() + b.ar.air()))))
+                                    !TextUtilities.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(ObjectUrl.ToLower(), listName.ToLower() + b.ar.air()))))
                                 {
                                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
                                     dw = b.ar.ais();
                                     dx = b.ar.ait();
-                                    E1WXf = KSsPu;
+                                    LoggedObjectPath = ObjectUrl;
                                     dz = gc;
                                     eh = b.ar.Ѕ();
                                     ei = b.ar.Ѕ();
@@ -829,7 +829,7 @@ namespace Pelvera.SPListX.Exporting
                                     // the current provider and version settings.
                                     fy = new VersionSelector(cz, db(), fz.SourceSite.Provider, OVau3Z);
                                     RemoteObjectType remoteObjectType = RemoteObjectType.Web;
-                                    Object remoteObject = WLqt4Z(KSsPu, fy, ref remoteObjectType);
+                                    Object remoteObject = WLqt4Z(ObjectUrl, fy, ref remoteObjectType);
 
                                     // A path that resolves to nothing, or to a whole web, cannot
                                     // be exported as a list item. It is recorded with status -700,
@@ -838,17 +838,17 @@ namespace Pelvera.SPListX.Exporting
                                     if (remoteObject == null || remoteObjectType == RemoteObjectType.Web)
                                     {
                                         listName = currentList == null ? string.Empty : currentList.__n146b601a6eddf6b8feebfbba().__na125081a0ea7a5c88b26f709();
-                                        url = xmw2z == b.ar.aab() ? b.ar.bao() : xmw2z;
+                                        url = ResultRemarks == b.ar.aab() ? b.ar.bao() : ResultRemarks;
                                         eo = b.ar.acw();
-                                        bWxRE = -700;
-                                        xmw2z = url;
+                                        ResultNumber = -700;
+                                        ResultRemarks = url;
                                         ec = b.ar.κ();
                                         ek = string.Empty;
                                         OOkLy = 2;
                                         el = true;
                                         it();
 
-                                        kl(E1WXf, dz, 0, 0, 0, 0);
+                                        kl(LoggedObjectPath, dz, 0, 0, 0, 0);
 
                                         // The tracking row is saved with the ajt text, while the
                                         // status report above was sent with the κ text.
@@ -933,13 +933,13 @@ namespace Pelvera.SPListX.Exporting
                                             else
                                             {
                                                 listName = string.Empty;
-                                                bWxRE = -700;
-                                                xmw2z = url;
+                                                ResultNumber = -700;
+                                                ResultRemarks = url;
                                                 ec = b.ar.aib();
                                                 it();
                                                 ja();
 
-                                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                                                 ec = b.ar.bao();
                                                 eo = b.ar.acw();
 
@@ -980,13 +980,13 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.aju());
+                                    Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajb(), b.ar.aju());
                                 }
                             }                            
                         }
                         catch (Exception exc)
                         {
-                            Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.ajv(), exc.Message, KSsPu);
+                            Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ajv(), exc.Message, ObjectUrl);
                         }
                         // fo is set back once the item is done and progress is refreshed, even
                         // when the item threw.
@@ -1030,7 +1030,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.aja(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aja(), exc.Message);
             }
             finally
             {
@@ -1088,7 +1088,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                Logger.eWkNW().WriteToLog(b.ar.vl(), b.ar.aix(), exc.Message);
+                Logger.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aix(), exc.Message);
             }
 
             return eventTitle;            

@@ -50,15 +50,15 @@ namespace Pelvera.SPListX.Exporting
 							tc.ks = bg.aej();
 							tc.QHQfc = Path.GetDirectoryName(fileUrl);
 							tc.kt = fileUrl;
-							tc.E1WXf = fileUrl;
+							tc.LoggedObjectPath = fileUrl;
 							tc.lf = Path.GetFileName(fileUrl);
 							tc.OOkLy = 0;
 							tc.lc = bg.aek();
 							tc.ld = bg.aek();
 							tc.kv = bg.ael();
 							tc.MB3y8Z = "";
-							tc.bWxRE = 0;
-							tc.xmw2z = "";
+							tc.ResultNumber = 0;
+							tc.ResultRemarks = "";
 							tc.kw = "";
 							tc.kx = "";
 							tc.la = DateTime.Now;
@@ -77,9 +77,9 @@ namespace Pelvera.SPListX.Exporting
 							tc.kx = bg.aem();
 
 							tc.lw++;
-							tc.bWxRE = 1;
+							tc.ResultNumber = 1;
 							tc.rb();
-							tc.pq(tc.E1WXf, tc.ku, 1d, 1d, 0d, 0d);
+							tc.pq(tc.LoggedObjectPath, tc.ku, 1d, 1d, 0d, 0d);
 
 							// The size of the written file feeds the limit tracker before the
 							// result is chosen.
@@ -111,12 +111,12 @@ namespace Pelvera.SPListX.Exporting
 					catch (Exception caught)
 					{
 						// write into log file.
-						tc.bWxRE = -7;
+						tc.ResultNumber = -7;
 						tc.OOkLy = 0;
 						tc.kx = bg.adh();
 						tc.rb();
 						tc.pq(fileUrl, tc.ku, 0d, 0d, 0d, 0d);
-						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.aeo(), caught.Message);
+						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aeo(), caught.Message);
 					}
 				}
 				finally

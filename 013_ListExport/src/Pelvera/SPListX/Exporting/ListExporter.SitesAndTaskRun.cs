@@ -83,9 +83,9 @@ namespace Pelvera.SPListX.Exporting
                                 iq = string.Empty;
                                 PrepareCustomMetadataRuleTableStructure();
                                 CwoPMZ(listInfo, ref ColumnSet, true);
-                                KSsPu = listInfo.__na125081a0ea7a5c88b26f709();
+                                ObjectUrl = listInfo.__na125081a0ea7a5c88b26f709();
                                 currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
-                                E1WXf = listInfo.__na125081a0ea7a5c88b26f709();
+                                LoggedObjectPath = listInfo.__na125081a0ea7a5c88b26f709();
                                 listColumns = listInfo.__nec6e1c77fb34b500939e1aa0();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
@@ -107,14 +107,14 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A null entry is logged and reported as a row with zero counts,
                                 // and the loop moves on.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bap(), bg.baq());
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.baq());
                                 currentUrl = string.Empty;
-                                bWxRE = -700;
-                                xmw2z = sourcePath;
+                                ResultNumber = -700;
+                                ResultRemarks = sourcePath;
                                 kx = bg.agj();
                                 lj = bg.agl();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                                 ri();
                                 kx = bg.bar();
                                 rj();
@@ -122,14 +122,14 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (Exception ex)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bap(), bg.bas(), ex.Message);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.bas(), ex.Message);
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bap(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -156,16 +156,16 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
-                    object remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
                     {
                         // Establish Web for Processing
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                        KSsPu = web.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         kv = bg.ψ();
                         lg = true;
                         XewKZ = 0;
@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -183,7 +183,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         // The order of these checks sets priority: a false bqm outranks
                         // cancellation, and cancellation outranks the evaluation check. Only one
@@ -203,7 +203,7 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                        KSsPu = list.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         kv = bg.ban();
                         lg = true;
                         XewKZ = 0;
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -235,12 +235,12 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Processing Folder
                         __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        KSsPu = folder.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
                         lg = true;
                         lo = true;
                         // LastIndexOf returns -1 when the separator is absent. Adding one then
                         // gives index 0, so the whole URL becomes the name.
-                        string folderName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         folderName = TruncateFileName(folderName);
                         string folderPath = ia + bg.җ() + folderName;
                         bqo = 1;
@@ -249,11 +249,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         MB3y8Z = sitePath;
@@ -273,7 +273,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         // The local reference is dropped once the folder has been handled.
@@ -291,9 +291,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Establish Item for Processing
                         __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        KSsPu = item.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
                         lo = true;
-                        string itemName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
                         string itemPath = ia + bg.җ() + itemName;
                         bqo = 1;
@@ -304,11 +304,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         MB3y8Z = sitePath;
@@ -324,7 +324,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -339,10 +339,10 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (hw.__n092b58ae8835945738faf618() != bg.aex())
                     {
-                        bWxRE = -3;
+                        ResultNumber = -3;
                         kx = bg.bao();
                         rb();
-                        pq(E1WXf, ku, 0, 0, 0, 0);
+                        pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                     }
                 }
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
@@ -378,13 +378,13 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
         /// <summary>
         /// Exports one search hit. When objectType is the default value, the object is resolved
-        /// from KSsPu first. Failures are logged and give None.
+        /// from ObjectUrl first. Failures are logged and give None.
         /// </summary>
         internal ListExporter.ProcessState ProcessSearchResult(string sitePath, RemoteObjectType objectType, object remoteObject)
         {
@@ -399,8 +399,8 @@ namespace Pelvera.SPListX.Exporting
                 {
                     kr = bg.bai();
                     ks = bg.baj();
-                    E1WXf = KSsPu;
-                    kt = KSsPu;
+                    LoggedObjectPath = ObjectUrl;
+                    kt = ObjectUrl;
                     lf = "";
                     OOkLy = 1;
                     ku = ia;
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
                     // up here by URL.
                     if (objectType == default(RemoteObjectType))
                     {
-                        remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     }
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
@@ -426,15 +426,15 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (YkOpB == false)
                         {
-                            bWxRE = -700;
+                            ResultNumber = -700;
                             OOkLy = 0;
                             kx = bg.agf();
-                            xmw2z = bg.agg();
+                            ResultRemarks = bg.agg();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             ri();
                             rj();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), KSsPu);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == RemoteObjectType.SPWeb && hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow)
@@ -442,10 +442,10 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                        KSsPu = web.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -454,7 +454,7 @@ namespace Pelvera.SPListX.Exporting
                             lm = false;
                             kx = bg.ape();
                             rb();
-                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                         }
                         if (bqm == false)
                         { mh = ExportResult.CouldntContinue; }
@@ -470,12 +470,12 @@ namespace Pelvera.SPListX.Exporting
                         bqo = 1;
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                        KSsPu = list.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -498,9 +498,9 @@ namespace Pelvera.SPListX.Exporting
                     {
                         lk = bg.afv();
                         __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                        KSsPu = folder.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
                         lo = true;
-                        string folderName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         folderName = TruncateFileName(folderName);
                         string folderPath = ia + bg.җ() + folderName;
                         bqo = 1;
@@ -511,11 +511,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         if (bqj == true)
@@ -530,7 +530,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -548,9 +548,9 @@ namespace Pelvera.SPListX.Exporting
                         lk = bg.afv();
                         // Establish Item for Processing
                         __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                        KSsPu = item.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = item.__na125081a0ea7a5c88b26f709();
                         lo = true;
-                        string itemName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
                         itemName = TruncateFileName(itemName);
                         string itemPath = ia + bg.җ() + itemName;
                         bqo = 1;
@@ -561,11 +561,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             a.l.lDpGfZ(ia);
                         }
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         kw = "";
                         kx = "";
                         if (bqj == true)
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
                                 ku = string.Empty;
                                 kx = bg.ape();
                                 rb();
-                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             }
                         }
                         remoteObject = null;
@@ -623,7 +623,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.agi(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -662,7 +662,7 @@ namespace Pelvera.SPListX.Exporting
                         iq = ou(iq, bg.bae() + ex.Message);
                         // Each close failure is counted, which later downgrades a Complete result.
                         MUwWw++;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.baf(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
                     }
                     finally
                     {
@@ -693,7 +693,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bag(), bg.bah(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), bg.bah(), ex.Message);
             }
             try
             {
@@ -705,7 +705,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bag(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), ex.Message);
             }
             // A run that otherwise completed is downgraded to Incomplete when any error was
             // counted in MUwWw, such as a failed close here or a failed batch file load.
@@ -755,7 +755,7 @@ namespace Pelvera.SPListX.Exporting
                 iw = ix > 0;
                 __n4298f007b9e97f2cb81a2057();
                 jn.Clear();
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
                 if (mh == ExportResult.Complete)
                 {
                     runResult = RunTaskResult.Complete;
@@ -785,9 +785,9 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), taskName, ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), taskName, ex.Message);
             }
-            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), runResult.ToString());
+            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), runResult.ToString());
             return runResult;
         }
         /// <summary>
@@ -803,7 +803,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(this.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(this.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
             }
             return false;
         }
@@ -840,7 +840,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.baa(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.baa(), ex.Message);
             }
             return userName;
         }
@@ -899,13 +899,13 @@ namespace Pelvera.SPListX.Exporting
                 else
                 {
                     ip = bg.azv();
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azw(), bg.azx());
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azw(), bg.azx());
                 }
             }
             catch (Exception ex)
             {
                 MUwWw++;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azy(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azy(), ex.Message);
                 // A missing file gets a fixed message. Otherwise the exception text itself is
                 // shown.
                 if (!File.Exists(hw.BatchOptions.BatchFileName))

@@ -60,8 +60,8 @@ namespace Pelvera.SPListX.Exporting
                 {
                     dw = b.ar.ahj();
                     dx = b.ar.ahk();
-                    E1WXf = KSsPu;
-                    dy = KSsPu;
+                    LoggedObjectPath = ObjectUrl;
+                    dy = ObjectUrl;
                     ek = "";
                     OOkLy = 1;
                     dz = gc;
@@ -71,7 +71,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
 
                     RemoteObjectType objectType = (RemoteObjectType)0;
-                    object requestObject = currentList.GetWeb().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object requestObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
@@ -89,16 +89,16 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (!YkOpB)
                         {
-                            bWxRE = -700;
+                            ResultNumber = -700;
                             OOkLy = 0;
                             ec = b.ar.ahn();
-                            xmw2z = b.ar.aho();
+                            ResultRemarks = b.ar.aho();
 
                             it();
-                            kl(E1WXf, dz, 0, 0, 0, 0);
+                            kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             ja();
                             jb();
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), KSsPu);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == (RemoteObjectType)2 && fz.SearchRuleSettings.SearchEnumeration == SearchRuleSettings.SearchEnumerationType.SearchByMethod)
@@ -107,15 +107,15 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         var eListManager = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)requestObject;
-                        KSsPu = eListManager.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = eListManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))
                         {
                             // The Substring removes the root prefix and the one separator
                             // character after it. With a prefix of length 20, the relative path
-                            // starts at index 21. When KSsPu is no longer than the prefix, the
+                            // starts at index 21. When ObjectUrl is no longer than the prefix, the
                             // relative path is empty.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)),
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -126,7 +126,7 @@ namespace Pelvera.SPListX.Exporting
                             er = false;
                             ec = b.ar.wi();
                             it();
-                            kl(E1WXf, dz, 0, 0, 0, 0);
+                            kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                         }
 
                         // The order of these checks sets precedence: a failed run (azp false)
@@ -147,11 +147,11 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         var eListViewManager = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)requestObject;
-                        KSsPu = eListViewManager.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = eListViewManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1),
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -177,23 +177,23 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ep = b.ar.ahl();
                         var folderListItem = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)requestObject;
-                        KSsPu = folderListItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = folderListItem.__na125081a0ea7a5c88b26f709();
 
                         et = true;
                         // When the separator is missing, LastIndexOf returns -1 and the +1 makes
                         // it 0, so the whole path is used as the name.
-                        string enteredFolder = KSsPu.Substring(KSsPu.LastIndexOf(b.ar.vp()) + 1);
+                        string enteredFolder = ObjectUrl.Substring(ObjectUrl.LastIndexOf(b.ar.vp()) + 1);
                         enteredFolder = TrimFileNameIfExpected(enteredFolder);
                         string rootFolder = gc + b.ar.vp() + enteredFolder;
 
                         azr = 1;
                         azs = 0;
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         eb = "";
                         ec = "";
 
@@ -209,7 +209,7 @@ namespace Pelvera.SPListX.Exporting
                                 dz = "";
                                 ec = b.ar.wi();
                                 it();
-                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             }
                         }
 
@@ -229,23 +229,23 @@ namespace Pelvera.SPListX.Exporting
                     {
                         ep = b.ar.ahl();
                         var fileListItem = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)requestObject;
-                        KSsPu = fileListItem.__na125081a0ea7a5c88b26f709();
+                        ObjectUrl = fileListItem.__na125081a0ea7a5c88b26f709();
 
                         et = true;
                         // As with folders, a path with no separator gives index 0, and the whole
                         // path is taken as the file name before trimming.
-                        string enteredFile = KSsPu.Substring(KSsPu.LastIndexOf(b.ar.vp()) + 1);
+                        string enteredFile = ObjectUrl.Substring(ObjectUrl.LastIndexOf(b.ar.vp()) + 1);
                         enteredFile = TrimFileNameIfExpected(enteredFile);
                         string rootFolder = gc + b.ar.vp() + enteredFile;
 
                         azr = 1;
                         azs = 0;
 
-                        E1WXf = KSsPu;
+                        LoggedObjectPath = ObjectUrl;
                         dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
-                        bWxRE = 0;
-                        xmw2z = "";
+                        ResultNumber = 0;
+                        ResultRemarks = "";
                         eb = "";
                         ec = "";
 
@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
                                 dz = "";
                                 ec = b.ar.wi();
                                 it();
-                                kl(E1WXf, dz, 0, 0, 0, 0);
+                                kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             }
                         }
 
@@ -314,7 +314,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                     b.ar.vl(), b.ar.ahp(), ex.Message);
             }
 
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         gl = jr(gl, b.ar.ahf() + ex.Message);
                         MUwWw++;
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
                     }
                     finally
                     {
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ahh(), b.ar.ahi(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), b.ar.ahi(), ex.Message);
             }
 
             #endregion
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ahh(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), ex.Message);
             }
             #endregion
 
@@ -469,7 +469,7 @@ namespace Pelvera.SPListX.Exporting
                 __n4298f007b9e97f2cb81a2057();
                 hb.Clear();
 
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
 
                 // Incomplete and CouldntContinue both map to InCompleteByException. Any other fl
                 // value keeps that default.
@@ -484,10 +484,10 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ahe(), taskName, ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), taskName, ex.Message);
             }
 
-            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ahe(), runResult.ToString());
+            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), runResult.ToString());
             return runResult;
         }
 
@@ -504,7 +504,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
                 return false;
             }
             return false;
@@ -533,7 +533,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.aha(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aha(), ex.Message);
             }
             return sharedNetworkPath;
         }
@@ -601,12 +601,12 @@ namespace Pelvera.SPListX.Exporting
                     return true;
                 }
                 gk = b.ar.agv();
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.agw(), b.ar.agx());
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agw(), b.ar.agx());
             }
             catch (Exception ex)
             {
                 MUwWw++;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
                 // When the batch file is absent, gk gets the fixed agz text instead of the
                 // exception message.
                 if (!System.IO.File.Exists(fz.BatchOptions.BatchFileName)) gk = b.ar.agz();
@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Looks up ListUrl first through the manager built for it. Only when that returns null
         /// does it fall back to the request manager's own lookup. On error it returns null and
-        /// records the reason in xmw2z.
+        /// records the reason in ResultRemarks.
         /// </summary>
         private object GetRequestObject(String ListUrl, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 requestManager, ref RemoteObjectType objectType)
         {
@@ -643,13 +643,13 @@ namespace Pelvera.SPListX.Exporting
             {
                 // For SOAP faults, the detail text from the server is kept instead of the generic
                 // message.
-                xmw2z = ex.Detail.InnerText;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, xmw2z, ex.Message);
+                ResultRemarks = ex.Detail.InnerText;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ResultRemarks, ex.Message);
             }
             catch (Exception ex)
             {
-                xmw2z = ex.Message;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ex.Message);
+                ResultRemarks = ex.Message;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ex.Message);
             }
             finally
             {
@@ -881,7 +881,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (Exception ex)
                 {
                     gl = ex.Message;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.agf(), b.ar.agr(),
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), b.ar.agr(),
                                                     fz.Metadata.MetadataFileExportPath, ex.Message);
                 }
             }

@@ -6,8 +6,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     public partial class TaskRunnerCore:TaskRunnerBase,__neb8e40d572004dcfc5f37f2a.C0mct
     {
         /// <summary>
-        /// Processes one list item and records its outcome: bWxRE holds the status code, cn the
-        /// status text, xmw2z the message, and cs and NNjy9 the running totals. If kr rejects the
+        /// Processes one list item and records its outcome: ResultNumber holds the status code, cn the
+        /// status text, ResultRemarks the message, and cs and NNjy9 the running totals. If kr rejects the
         /// item, only fd is set; progress is not advanced and nothing is reported.
         /// </summary>
         private void kx(string sourceName, double progressStep, bool useUpdatedMessage, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem)
@@ -27,7 +27,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // rather than importing.
                             if (CanAllowToImport)
                             {
-                                bWxRE = -10;
+                                ResultNumber = -10;
                                 cn = s8MOg.p.afg();
                             }
                             else
@@ -47,16 +47,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // they differ only in the status text chosen.
                                     if (succeeded && dr.ItemOptions.Option == 0)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         cn = s8MOg.p.afh();
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
                                     else if (succeeded)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         if (useUpdatedMessage)
                                         {
                                             cn = s8MOg.p.afi();
@@ -66,7 +66,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             cn = s8MOg.p.afp();
                                         }
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
@@ -74,10 +74,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 catch (System.Exception ex)
                                 {
                                     succeeded = false;
-                                    bWxRE = -7;
-                                    xmw2z = ex.Message;
+                                    ResultNumber = -7;
+                                    ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
-                                    RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
+                                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
                                 finally
                                 {
@@ -90,7 +90,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         else
                         {
                             succeeded = false;
-                            bWxRE = 20;
+                            ResultNumber = 20;
                             cn = s8MOg.p.afl();
                             cz++;
                         }
@@ -98,10 +98,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     catch (System.Exception ex)
                     {
                         succeeded = false;
-                        bWxRE = -7;
-                        xmw2z = ex.Message;
+                        ResultNumber = -7;
+                        ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
+                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
                     finally
                     {
@@ -120,30 +120,30 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // A separator is added only when there is already a message that
                             // doesn't end with xp, so an empty message never gets a leading
                             // separator.
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adj() + MetadataValidationMessage;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adj() + MetadataValidationMessage;
                             gm(gi, MetadataValidationMessage);
                         }
                         if (fa)
                         {
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adl() + gh;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adl() + gh;
                         }
                         // An approval-status error from jr (approvalStatusError) is merged into the item
                         // message here.
                         if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
+                            ResultRemarks = hq(ResultRemarks, s8MOg.p.afn() + approvalStatusError);
                         }
                         // A successful item that still carries a message gets the afo suffix on
                         // its status text, marking success with warnings.
-                        if (bWxRE > 0 && xmw2z.Trim() != string.Empty)
+                        if (ResultNumber > 0 && ResultRemarks.Trim() != string.Empty)
                         {
                             cn = cn + s8MOg.p.afo();
                         }
@@ -178,7 +178,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             if (CanAllowToImport)
                             {
-                                bWxRE = -10;
+                                ResultNumber = -10;
                                 cn = s8MOg.p.afg();
                             }
                             else
@@ -188,16 +188,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     succeeded = kz(listItem, out cr, out cp);
                                     if (succeeded && dr.ItemOptions.Option == 0)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         cn = s8MOg.p.afh();
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
                                     else if (succeeded)
                                     {
-                                        xmw2z = "";
+                                        ResultRemarks = "";
                                         if (IsRomWSAccessible)
                                         {
                                             // fr is set by la when the field named Ι is assigned,
@@ -207,7 +207,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                         cn = s8MOg.p.afi();
                                         cl = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                        bWxRE = 1;
+                                        ResultNumber = 1;
                                         cs += ff;
                                         NNjy9++;
                                     }
@@ -215,10 +215,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 catch (System.Exception ex)
                                 {
                                     succeeded = false;
-                                    bWxRE = -7;
-                                    xmw2z = ex.Message;
+                                    ResultNumber = -7;
+                                    ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
-                                    RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
+                                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
                                 finally
                                 {
@@ -232,7 +232,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         else
                         {
                             succeeded = false;
-                            bWxRE = 20;
+                            ResultNumber = 20;
                             cn = s8MOg.p.afl();
                             cz++;
                         }
@@ -240,10 +240,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     catch (System.Exception ex)
                     {
                         succeeded = false;
-                        bWxRE = -7;
-                        xmw2z = ex.Message;
+                        ResultNumber = -7;
+                        ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
+                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
                     finally
                     {
@@ -255,26 +255,26 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 ea = true;
                                 gs();
                             }
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adj() + MetadataValidationMessage;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adj() + MetadataValidationMessage;
                             gm(gi, MetadataValidationMessage);
                         }
                         if (fa)
                         {
-                            if (xmw2z != string.Empty && !xmw2z.EndsWith(s8MOg.p.xp()))
+                            if (ResultRemarks != string.Empty && !ResultRemarks.EndsWith(s8MOg.p.xp()))
                             {
-                                xmw2z = xmw2z + s8MOg.p.adk();
+                                ResultRemarks = ResultRemarks + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adl() + gh;
+                            ResultRemarks = ResultRemarks + s8MOg.p.adl() + gh;
                         }
                         if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
+                            ResultRemarks = hq(ResultRemarks, s8MOg.p.afn() + approvalStatusError);
                         }
-                        if (bWxRE > 0 && xmw2z.Trim() != string.Empty)
+                        if (ResultNumber > 0 && ResultRemarks.Trim() != string.Empty)
                         {
                             cn = cn + s8MOg.p.afo();
                         }
@@ -315,7 +315,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 this.ez = true;
                 this.gi = rows[0];
             }
-            else if (ooBIY != null)
+            else if (ImportedMetadataTable != null)
             {
                 this.ez = false;
                 if (this.fe || this.dr.Lookup.DoesMetadataContainForDocumentVersions)
@@ -423,7 +423,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 catch (System.Exception ex)
                 {
-                    RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aeh(), s8MOg.p.adg(), s8MOg.p.afc(), ex.Message);
+                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.adg(), s8MOg.p.afc(), ex.Message);
                 }
                 succeeded = file.D9k1V();
 
@@ -447,11 +447,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.zm(), ex.Message);
+                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.zm(), ex.Message);
                     }
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     cn = s8MOg.p.adi();
-                    xmw2z = errorMessage;
+                    ResultRemarks = errorMessage;
                 }
                 else
                 {
@@ -462,9 +462,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.afe(), ex.Message);
+                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.afe(), ex.Message);
                     }
-                    xmw2z = "";
+                    ResultRemarks = "";
                     cn = s8MOg.p.aff();
                 }
             }
@@ -581,7 +581,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (!lm(listItem))
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afb());
+                            ResultRemarks = hq(ResultRemarks, s8MOg.p.afb());
                         }
                     }
                 }
@@ -603,9 +603,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (!succeeded)
                 {
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     cn = s8MOg.p.adi();
-                    xmw2z = hq(xmw2z, errorMessage);
+                    ResultRemarks = hq(ResultRemarks, errorMessage);
                 }
                 else
                 {
@@ -676,13 +676,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (!succeeded)
                 {
-                    bWxRE = -800;
+                    ResultNumber = -800;
                     cn = s8MOg.p.adi();
-                    xmw2z = errorMessage;
+                    ResultRemarks = errorMessage;
                 }
                 else
                 {
-                    xmw2z = "";
+                    ResultRemarks = "";
                     cn = s8MOg.p.adh();
                 }
             }
@@ -726,14 +726,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
+                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
                     }
                 }
                 return summary.Length == 0 ? string.Empty : summary.ToString();
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
             }
             finally
             {
@@ -775,14 +775,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
+                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
                     }
                 }
                 return summary.Length == 0 ? string.Empty : summary.ToString();
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
             }
             finally
             {
@@ -825,7 +825,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aex(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aex(), ex.Message);
             }
         }
 
@@ -886,7 +886,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aew(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aew(), ex.Message);
             }
 
             return message;
@@ -949,7 +949,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aev(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aev(), ex.Message);
             }
 
             return message;
@@ -1055,7 +1055,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aeu(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aeu(), ex.Message);
             }
 
             return message;
@@ -1101,7 +1101,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aej(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aej(), ex.Message);
             }
 
             return result;
@@ -1118,7 +1118,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aei(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aei(), ex.Message);
             }
         }
 
@@ -1171,7 +1171,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aeg(), ex.Message);
+                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aeg(), ex.Message);
             }
             finally
             {
