@@ -47,7 +47,7 @@ namespace App.Migration
                     }
                     if (AssociationNode.Attributes[Strings.clo()] != null)
                     {
-                        associationList = ConnectionSettings.yqPy0Z(AssociationNode.Attributes[Strings.clo()].Value);
+                        associationList = ConnectionSettings.GetListById(AssociationNode.Attributes[Strings.clo()].Value);
 
                         mappedList1 = ItemLookup.__n998eff0a2a508766b4abd925(associationList.BYp5WZ());
 
@@ -113,7 +113,7 @@ namespace App.Migration
 
                     if (historyNode.Attributes[Strings.cly()] != null)
                     {
-                        DocumentSetRef refList = ConnectionSettings.yqPy0Z(historyNode.Attributes[Strings.cly()].Value);
+                        DocumentSetRef refList = ConnectionSettings.GetListById(historyNode.Attributes[Strings.cly()].Value);
                         DocumentSetRef mappedRefList = ItemLookup.__n998eff0a2a508766b4abd925(refList.BYp5WZ());
                         if (mappedRefList != null)
                         {
@@ -124,7 +124,7 @@ namespace App.Migration
 
                     if (historyNode.Attributes[Strings.bsm()] != null)
                     {
-                        hisList = ConnectionSettings.yqPy0Z(historyNode.Attributes[Strings.bsm()].Value);
+                        hisList = ConnectionSettings.GetListById(historyNode.Attributes[Strings.bsm()].Value);
                         mappedList2 = ItemLookup.__n998eff0a2a508766b4abd925(hisList.BYp5WZ());
 
                         if (mappedList2 != null)
@@ -151,7 +151,7 @@ namespace App.Migration
 
                     if (historyNode.Attributes[Strings.bsk()] != null)
                     {
-                        DocumentSetRef taskList = ConnectionSettings.yqPy0Z(historyNode.Attributes[Strings.bsk()].Value);
+                        DocumentSetRef taskList = ConnectionSettings.GetListById(historyNode.Attributes[Strings.bsk()].Value);
                         DocumentSetRef mappedTaskList = ItemLookup.__n998eff0a2a508766b4abd925(taskList.BYp5WZ());
 
                         if (mappedTaskList != null)
@@ -571,7 +571,7 @@ namespace App.Migration
                             // The cko fragment is removed so that the bare reference can be
                             // resolved against the source site.
                             string listRef = attr.Value.Replace(Strings.cko(), "");
-                            DocumentSetRef srcRefList = ConnectionSettings.yqPy0Z(listRef);
+                            DocumentSetRef srcRefList = ConnectionSettings.GetListById(listRef);
                             DocumentSetRef mappedList = ItemLookup.__n998eff0a2a508766b4abd925(srcRefList.BYp5WZ());
                             // Resolution first maps by the source list's name on the target. If
                             // that fails, it asks QIpLJ with the target request. If both fail, the

@@ -112,7 +112,7 @@ namespace App.Migration
                                                 // The reference is looked up in ItemLookup first,
                                                 // and QIpLJ is asked only when that lookup returns
                                                 // null.
-                                                DocumentSetRef firstSource = ConnectionSettings.yqPy0Z(firstId.ToString());
+                                                DocumentSetRef firstSource = ConnectionSettings.GetListById(firstId.ToString());
                                                 firstRef = ItemLookup.__n998eff0a2a508766b4abd925(firstSource.BYp5WZ());
                                                 if (firstRef != null)
                                                 {
@@ -152,7 +152,7 @@ namespace App.Migration
                                             // two references failed.
                                             if (secondId != Guid.Empty)
                                             {
-                                                DocumentSetRef secondSource = ConnectionSettings.yqPy0Z(secondId.ToString());
+                                                DocumentSetRef secondSource = ConnectionSettings.GetListById(secondId.ToString());
                                                 secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                 if (secondRef != null)
                                                 {
@@ -252,7 +252,7 @@ namespace App.Migration
                                                 }
                                                 if (firstId != Guid.Empty)
                                                 {
-                                                    DocumentSetRef firstSource = ConnectionSettings.yqPy0Z(firstId.ToString());
+                                                    DocumentSetRef firstSource = ConnectionSettings.GetListById(firstId.ToString());
                                                     firstRef = ItemLookup.__n998eff0a2a508766b4abd925(firstSource.BYp5WZ());
                                                     if (firstRef != null)
                                                     {
@@ -279,7 +279,7 @@ namespace App.Migration
                                                 }
                                                 if (secondId != Guid.Empty)
                                                 {
-                                                    DocumentSetRef secondSource = ConnectionSettings.yqPy0Z(secondId.ToString());
+                                                    DocumentSetRef secondSource = ConnectionSettings.GetListById(secondId.ToString());
                                                     secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                     if (secondRef != null)
                                                     {
