@@ -1072,13 +1072,13 @@ namespace Pelvera.SPListX.Exporting
 				}
 				else
 				{
-					format = wpJVOZ(columnData.fPbqP.ToString());
+					format = GetDefaultFormat(columnData.fPbqP.ToString());
 				}
 
 				// Try using the default formats if no formats are matching the specified custom formats.
 				if (format == null || format.customFormat == null)
 				{
-					format = wpJVOZ(columnData.fPbqP.ToString());
+					format = GetDefaultFormat(columnData.fPbqP.ToString());
 				}
 
 				// Customized numeric or datetime value.

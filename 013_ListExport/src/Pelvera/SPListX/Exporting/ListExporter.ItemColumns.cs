@@ -475,11 +475,11 @@ namespace Pelvera.SPListX.Exporting
 				}
 				else
 				{
-					metadataFormats = wpJVOZ(column.fPbqP.ToString());
+					metadataFormats = GetDefaultFormat(column.fPbqP.ToString());
 				}
 				if (metadataFormats == null || metadataFormats.customFormat == null)
 				{
-					metadataFormats = wpJVOZ(column.fPbqP.ToString());
+					metadataFormats = GetDefaultFormat(column.fPbqP.ToString());
 				}
 				if (metadataFormats != null && metadataFormats.customFormat != null)
 				{

@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         // When custom formats are configured, the node is looked up by key pair
-                        // through ni; otherwise wpJVOZ gives the default node. With no node, the
+                        // through ni; otherwise GetDefaultFormat gives the default node. With no node, the
                         // raw value is written unchanged.
                         if (customValues.Keys.Contains(bg.aax()))
                         {
@@ -127,7 +127,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                matchingNode = this.wpJVOZ(bg.alj());
+                                matchingNode = this.GetDefaultFormat(bg.alj());
                             }
 
                             if (matchingNode != null)
@@ -146,7 +146,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                matchingNode = this.wpJVOZ(bg.aoe());
+                                matchingNode = this.GetDefaultFormat(bg.aoe());
                             }
                             if (matchingNode != null)
                             {
@@ -196,7 +196,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    matchingNode = this.wpJVOZ(bg.aoe());
+                                    matchingNode = this.GetDefaultFormat(bg.aoe());
                                 }
                                 if (matchingNode != null)
                                 {
@@ -223,7 +223,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    matchingNode = this.wpJVOZ(bg.alj());
+                                    matchingNode = this.GetDefaultFormat(bg.alj());
                                 }
                                 if (matchingNode != null)
                                 {
