@@ -110,8 +110,8 @@ namespace BdcFields {
                 } else if (Kind == ResourceStrings.atd()) {
                     SourceDefinition sourceDefinition = null;
                     try {
-                        if (context != null && context.sl5SsZ != null) {
-                            sourceDefinition = context.sl5SsZ.czk;
+                        if (context != null && context.Site != null) {
+                            sourceDefinition = context.Site.czk;
                         }
 
                         if (element.HasAttribute(ResourceStrings.bos())) {
@@ -799,7 +799,7 @@ namespace BdcFields {
                                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bne(), ResourceStrings.bnf(), value);
                             } else {
                                 // Make a Call to Query the List
-                                MMSQuery = Context.Eqk0U.qLDL2Z(Context.sl5SsZ.czh, Context.deo, Name, InstanceId, valueName, out RetValue);
+                                MMSQuery = Context.Eqk0U.qLDL2Z(Context.Site.czh, Context.deo, Name, InstanceId, valueName, out RetValue);
 
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around
@@ -861,9 +861,9 @@ namespace BdcFields {
             string resolvedId = string.Empty;
             try {
                 resolver = new BDCFieldsResolver();
-                resolver.Url = Context.sl5SsZ.czh + ResourceStrings.bna();
-                resolver.Credentials = Context.sl5SsZ.Kvmqi;
-                Context.sl5SsZ.Authenticator.ant(resolver);
+                resolver.Url = Context.Site.czh + ResourceStrings.bna();
+                resolver.Credentials = Context.Site.Kvmqi;
+                Context.Site.Authenticator.ant(resolver);
                 result = resolver.Resolve(BdcName, BdcEntity, Attrid, Value);
                 if (result.Status == ResolveStatus.UniqueMatch || result.Status == ResolveStatus.MultipleMatch) {
                     resolvedId = result.Identifier.Value;

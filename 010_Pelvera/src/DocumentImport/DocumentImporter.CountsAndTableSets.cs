@@ -257,9 +257,9 @@ namespace DocumentImport
 				if (ColumnRegistry.dbw.Count > 0)
 				{
 					listsService = new Lists();
-					listsService.Url = ColumnRegistry.GxUdFZ.sl5SsZ.czh + Resources.ResourceStrings.ғ();
+					listsService.Url = ColumnRegistry.GxUdFZ.Site.czh + Resources.ResourceStrings.ғ();
 					listsService.Credentials = bo;
-					ColumnRegistry.GxUdFZ.sl5SsZ.Authenticator.ant(listsService);
+					ColumnRegistry.GxUdFZ.Site.Authenticator.ant(listsService);
 					document = new XmlDocument();
 					updatesNode = document.CreateNode(XmlNodeType.Element, Resources.ResourceStrings.avv(), "");                     
 					StringBuilder builder = new StringBuilder();

@@ -70,7 +70,7 @@ namespace BdcFields
     public partial class LibraryInfo
     {
         /// <summary>The site the library is in.</summary>
-        internal SiteContext sl5SsZ
+        internal SiteContext Site
         {
             get { return site; }
         }
