@@ -238,9 +238,9 @@ namespace Pelvera.SPListX.Exporting
             ooBIY = new DataTable();
             umLokZ = true;
             // The REST search service is the default; in search mode, items are queried only when
-            // sEMdWZ is something other than REST. A REST setting is reported with status -900
+            // searchServiceType is something other than REST. A REST setting is reported with status -900
             // when the site is SharePoint 2010, and with -801 otherwise.
-            sEMdWZ = SearchServiceType.RestSearchService;
+            searchServiceType = SearchServiceType.RestSearchService;
             Iok3gZ = implementItemLevelSecurity;
             bOaGt = exportCurrentAndPreviousDocumentSetVersions;
             // This overwrites the default given to u8iPj a few lines above, so the caller's folder
@@ -674,7 +674,7 @@ namespace Pelvera.SPListX.Exporting
                                 // the query only when the search service is not REST and ig holds
                                 // no error.
                                 lv(fz.SearchRuleSettings, KSsPu);
-                                if (sEMdWZ != SearchServiceType.RestSearchService)
+                                if (searchServiceType != SearchServiceType.RestSearchService)
                                 {
                                     if (string.IsNullOrEmpty(ig))
                                     {
@@ -781,13 +781,13 @@ namespace Pelvera.SPListX.Exporting
                                         kl(E1WXf, dz, 0, 0, 0, 0);
                                     }
                                 }
-                                else if (!string.IsNullOrEmpty(ib) && sEMdWZ == SearchServiceType.FullTextsearchService)
+                                else if (!string.IsNullOrEmpty(ib) && searchServiceType == SearchServiceType.FullTextsearchService)
                                 {
                                     bWxRE = -101;
                                     ec = b.ar.Θ();
                                     xmw2z = b.ar.aab();
                                 }
-                                else if (ih != null && ih.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Sp2010 && sEMdWZ == SearchServiceType.RestSearchService)
+                                else if (ih != null && ih.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Sp2010 && searchServiceType == SearchServiceType.RestSearchService)
                                 {
                                     bWxRE = -900;
                                     ec = b.ar.ajs();

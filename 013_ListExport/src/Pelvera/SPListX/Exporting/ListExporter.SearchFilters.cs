@@ -414,17 +414,17 @@ namespace Pelvera.SPListX.Exporting
                             }
                             if (ju.__ne4e49f9f48beede450bd055a() == SearchServiceType.FAST)
                             {
-                                sEMdWZ = SearchServiceType.FAST;
+                                searchServiceType = SearchServiceType.FAST;
                                 this.js = ju.__n7ed5691269936f9d224384a6();
                                 this.FgQFUZ = ju.Vfd1ZZ();
                             }
                             else if (ju.__ne4e49f9f48beede450bd055a() == SearchServiceType.STSADM)
                             {
-                                sEMdWZ = SearchServiceType.STSADM;
+                                searchServiceType = SearchServiceType.STSADM;
                             }
                             else if (ju.__ne4e49f9f48beede450bd055a() == SearchServiceType.None)
                             {
-                                sEMdWZ = SearchServiceType.None;
+                                searchServiceType = SearchServiceType.None;
                                 try
                                 {
                                     // Failing to load the metadata or scopes is ignored on purpose
@@ -463,7 +463,7 @@ namespace Pelvera.SPListX.Exporting
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
                     bg.ama(), bg.ant(), ex.Message);
             }
-            return sEMdWZ;
+            return searchServiceType;
         }
         /// <summary>
         /// Builds the search query in ib. Servers up to SP2010 choose the builder by service type
