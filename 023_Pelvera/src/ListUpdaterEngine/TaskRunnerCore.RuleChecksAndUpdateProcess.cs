@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
             gw = "";
             gx = "";
             gy = "";
-            aAgrYZ = "";
+            actionColumnName = "";
             VVec4Z = "";
             u0tZSZ = "";
             G9UG9 = "";
@@ -399,7 +399,7 @@ namespace ListUpdaterEngine
                         try
                         {
                             gw = gn.Metadata.ReferenceColumn;
-                            aAgrYZ = gn.Metadata.ActionColumn;
+                            actionColumnName = gn.Metadata.ActionColumn;
                             u0tZSZ = gn.Metadata.AttachmentColumn;
                             // The Љ and Ј columns are optional. When a column is absent, its field
                             // keeps the empty value it was reset to above.
@@ -430,9 +430,9 @@ namespace ListUpdaterEngine
                             // VVec4Z and G9UG9 are not reset for each row. When the column is
                             // missing or the option is off, the value from the previous row
                             // carries over.
-                            if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(aAgrYZ) != -1)
+                            if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(actionColumnName) != -1)
                             {
-                                VVec4Z = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
+                                VVec4Z = (DBNull.Value.Equals(dr[actionColumnName]) ? "" : dr[actionColumnName].ToString());
                             }
                             if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(u0tZSZ) != -1)
                             {

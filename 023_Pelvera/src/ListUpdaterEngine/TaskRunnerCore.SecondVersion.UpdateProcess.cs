@@ -110,7 +110,7 @@ namespace ListUpdaterEngine
                                 try
                                 {
                                     gu = gl.Metadata.ReferenceColumn;
-                                    aAgrYZ = gl.Metadata.ActionColumn;
+                                    actionColumnName = gl.Metadata.ActionColumn;
                                     u0tZSZ = gl.Metadata.AttachmentColumn;
 
                                     // Path and FileLoc are optional columns. A missing column or
@@ -147,9 +147,9 @@ namespace ListUpdaterEngine
                                     // is reset for each row here.
                                     if (gl.Metadata.MixedActionOption)
                                     {
-                                        if (row.Table.Columns.IndexOf(aAgrYZ) != -1)
+                                        if (row.Table.Columns.IndexOf(actionColumnName) != -1)
                                         {
-                                            VVec4Z = (DBNull.Value.Equals(row[aAgrYZ])) ? "" : row[aAgrYZ].ToString();                                        
+                                            VVec4Z = (DBNull.Value.Equals(row[actionColumnName])) ? "" : row[actionColumnName].ToString();                                        
                                         }
                                     }
                                     
