@@ -85,7 +85,7 @@ namespace ExportApi
         public string BYp5WZ() => Target.Title;
 
         /// <summary>The signed-in context the item is read through.</summary>
-        public ExportHooks O8OGwZ() => new ExportHooks(Target.Context);
+        public ExportHooks GetHooks() => new ExportHooks(Target.Context);
 
         public Task<string> RpBinZ() => Target.Name;
 
@@ -258,7 +258,7 @@ namespace ExportApi
         /// <summary>The column's list, as the metadata resolvers read it.</summary>
         public ExportOptions __ne076367b87d8001260849ec1() => OwnerList;
 
-        public ExportHooks O8OGwZ() => OwnerList?.GetHooks();
+        public ExportHooks GetHooks() => OwnerList?.GetHooks();
 
         /// <summary>Whether a number column shows as a percentage; 011's column model keeps no such flag.</summary>
         public bool hXm86() => false;
@@ -504,7 +504,7 @@ namespace ExportApi
     {
         private Pelvera.SPListX.HyperExport.Permissions.MembershipInformation membership;
 
-        public ExportHooks GetClient() => O8OGwZ();
+        public ExportHooks GetClient() => GetHooks();
 
         /// <summary>Whether the permissions are read for an item (always, for an item handle).</summary>
         public bool IsItemScope() => true;

@@ -45,7 +45,7 @@ namespace ExportTasks
         private SharePointListExporter.FileType VersionType { get => ExportFileType; set => ExportFileType = value; }
 
         /// <summary>The signed-in context the file is downloaded through.</summary>
-        private ExportApi.ExportHooks ContentDownloader => ExportItem.O8OGwZ();
+        private ExportApi.ExportHooks ContentDownloader => ExportItem.GetHooks();
     }
 
     internal sealed partial class ItemExporter5

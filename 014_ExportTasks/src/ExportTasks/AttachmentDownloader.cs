@@ -59,7 +59,7 @@ namespace ExportTasks
             qy = libraryItem;
             _DestinationFolder = localLibraryPath;
             _SubTask = subTask;
-            qz = libraryItem.O8OGwZ();
+            qz = libraryItem.GetHooks();
         }
         #endregion
 

@@ -444,7 +444,7 @@ namespace ExportTasks
                                 // ResponseHeadersRead lets the body stream to disk without being
                                 // buffered in memory. A null or unsuccessful response falls back
                                 // to RPC.
-                                using (HttpResponseMessage httpResponseMessage = await zo.O8OGwZ().mJyn2(zp.x4GjlZ(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().mJyn2(zp.x4GjlZ(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                                 {
                                     if (httpResponseMessage == null)
                                     {
@@ -554,7 +554,7 @@ namespace ExportTasks
                 itemPath = await zo.__n3a21fcf66279c01ec0056d00();
                 string version = zp.xWEF7();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
-                written = zo.O8OGwZ().__n9afca96bf8fef3caf44db30a(webUrl, relativeUrl, true, version, stream);
+                written = zo.GetHooks().__n9afca96bf8fef3caf44db30a(webUrl, relativeUrl, true, version, stream);
             }
             catch (Exception ex)
             {

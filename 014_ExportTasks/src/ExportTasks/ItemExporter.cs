@@ -88,7 +88,7 @@ namespace ExportTasks
 			this.exporter = task.ExportSettings;
 			this.settings = task.Session;
 			this.session = task.Item;
-			this.version = session.O8OGwZ();
+			this.version = session.GetHooks();
 			this.sourceUrl = task.SourceUrl;
 			this.destination = task.Destination;
 			this.jobKey = task.JobKey;

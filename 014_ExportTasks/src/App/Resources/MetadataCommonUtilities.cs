@@ -24,7 +24,7 @@ namespace App.Resources
             FieldType = string.Empty;
             DefaultValue = string.Empty;
             Field = headerHandler;
-            this.ajg = headerHandler.O8OGwZ();
+            this.ajg = headerHandler.GetHooks();
             ColumnName = headerHandler.ytPx1Z();
             FieldType = headerHandler.__n78998f793778bde12540f073();
             DefaultValue = defaultValue;
