@@ -752,7 +752,7 @@ namespace ListUpdaterEngine
                 // counted 1000 times; any other error number leaves it resumable.
                 if (this.jd == bWxRE)
                 {
-                    if (this.L5xk8Z >= 1000)
+                    if (this.sameErrorCount >= 1000)
                     {
                         // no longer resumable as a job can throw error only upto 1000 time
                         return false;
@@ -779,19 +779,19 @@ namespace ListUpdaterEngine
                 {
                     if (this.jd == bWxRE && this.gn.Metadata.CountAsError)
                     {
-                        L5xk8Z++;
+                        sameErrorCount++;
                     }
                     else
                     {
                         // The first occurrence of a counted error sets the counter to 0, so the
                         // 1000 limit in bba is reached on the 1001st consecutive occurrence.
-                        L5xk8Z = 0;
+                        sameErrorCount = 0;
                         this.jd = bWxRE;
                     }
                 }
                 else
                 {
-                    L5xk8Z = 0;
+                    sameErrorCount = 0;
                     this.jd = bWxRE;
                 }
             }

@@ -462,10 +462,10 @@ namespace ListUpdaterEngine
             {
                 if (gr == bWxRE)
                 {
-                    // L5xk8Z is 0 at the first occurrence of an error and goes up by one on each
+                    // sameErrorCount is 0 at the first occurrence of an error and goes up by one on each
                     // repeat. So this turns false on the 1001st consecutive occurrence of the same
                     // error.
-                    if (L5xk8Z >= 1000)
+                    if (sameErrorCount >= 1000)
                     {
                         return false;
                     }
@@ -496,17 +496,17 @@ namespace ListUpdaterEngine
                 {
                     if (gr == bWxRE && fl.Metadata.CountAsError)
                     {
-                        L5xk8Z++;
+                        sameErrorCount++;
                     }
                     else
                     {
-                        L5xk8Z = 0;
+                        sameErrorCount = 0;
                         gr = bWxRE;
                     }
                 }
                 else
                 {
-                    L5xk8Z = 0;
+                    sameErrorCount = 0;
                     gr = bWxRE;
                 }
 
