@@ -116,7 +116,7 @@ Namespace AppHost
             Return UpdateCredentialInternal(profileName, password)
         End Function
 
-        Public Shared Function qnUIxZ(ByVal profileName As String, ByVal password As String) As Boolean
+        Public Shared Function StoreProfile(ByVal profileName As String, ByVal password As String) As Boolean
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 

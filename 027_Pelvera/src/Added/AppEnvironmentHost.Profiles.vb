@@ -19,7 +19,7 @@ Namespace AppEnvironmentHost
         End Function
 
         ''' <summary>Stores a new profile for the user name with its password; False when it can't be stored.</summary>
-        Public Shared Function qnUIxZ(ByVal userName As String, ByVal password As String) As Boolean
+        Public Shared Function StoreProfile(ByVal userName As String, ByVal password As String) As Boolean
             Return AddProfile(userName, password)
         End Function
 

@@ -29,7 +29,7 @@ Public Class RunAsDialog
             Try
                 If (StoredCredential.Exists(_userName, StoredCredentialType.Enterprise) = False) Then
 
-                    If (AppEnvironmentHost.ProfileHelper.qnUIxZ(_userName, _password)) Then
+                    If (AppEnvironmentHost.ProfileHelper.StoreProfile(_userName, _password)) Then
                         ' Only this line closes the dialog, since cmdOK sets no DialogResult
                         ' itself; every failure path leaves the form open for another try.
                         Me.DialogResult = Windows.Forms.DialogResult.OK

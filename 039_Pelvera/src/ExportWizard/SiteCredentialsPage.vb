@@ -122,7 +122,7 @@ Friend Class SiteCredentialsPage
                     AppHost.CredentialStore.__n0b651af0cda3c043356d4578(usernameOld, passwordOld)
                 End If
             Else
-                AppHost.CredentialStore.qnUIxZ(usernameOld, passwordOld)
+                AppHost.CredentialStore.StoreProfile(usernameOld, passwordOld)
             End If
 
             'Save the Destination Site credential info
@@ -140,7 +140,7 @@ Friend Class SiteCredentialsPage
                     AppHost.CredentialStore.__n0b651af0cda3c043356d4578(usernameOld, passwordOld)
                 End If
             Else
-                AppHost.CredentialStore.qnUIxZ(usernameOld, passwordOld)
+                AppHost.CredentialStore.StoreProfile(usernameOld, passwordOld)
             End If
 
         Catch ex As Exception

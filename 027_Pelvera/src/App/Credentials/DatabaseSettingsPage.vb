@@ -94,7 +94,7 @@ Partial Friend Class DatabaseSettingsPage
 
                 Else
 
-                    ApplicationHost.ProfileStore.qnUIxZ(dbName, pwd)
+                    ApplicationHost.ProfileStore.StoreProfile(dbName, pwd)
 
                 End If
 
