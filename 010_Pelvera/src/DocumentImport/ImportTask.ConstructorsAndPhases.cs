@@ -232,7 +232,7 @@ namespace DocumentImport
                     }
                     else if (taskType == Resources.Messages.bov() || taskType == Resources.Messages.bow())
                     {
-                        ImportSettings.dlc = ImportSettings.oCBFgZ();
+                        ImportSettings.dlc = ImportSettings.GetTaskSettingsCSVFile();
                     }
                     else if (taskType == Resources.Messages.bkg() || taskType == Resources.Messages.bkh())
                     {

@@ -586,7 +586,7 @@ namespace MetadataImport
 			{
 				// dcc and dfq are set here because CreateFileWriter and CreateDataWriter leave
 				// them unset when CopyFilesOnSave is on.
-				OutputWriter.dcc		= oCBFgZ(); 
+				OutputWriter.dcc		= GetTaskSettingsCSVFile(); 
 				OutputWriter.adk();
 
 				Archive.dfq	= __n24a8e812a644296a5c4b74e5();
@@ -746,8 +746,8 @@ namespace MetadataImport
 			// itself before calling adk.
 			if(!CopyFilesOnSave)
 			{
-				m_objOutputWriter.dcc = oCBFgZ();
-				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azm(),oCBFgZ());
+				m_objOutputWriter.dcc = GetTaskSettingsCSVFile();
+				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azm(),GetTaskSettingsCSVFile());
 				m_objOutputWriter.JBM4O();
 			}
 		}

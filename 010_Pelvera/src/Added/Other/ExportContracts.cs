@@ -64,7 +64,7 @@ namespace ExportContracts
         }
 
         /// <summary>The task's list of items to import (written on Save, read back into the row cache).</summary>
-        protected string oCBFgZ()
+        protected string GetTaskSettingsCSVFile()
         {
             return TaskSettingsCSVFile;
         }

@@ -47,7 +47,7 @@ namespace MetadataImport
             return TaskName;
         }
 
-        /// <summary>The task's list of items to import, the export handler's file (oCBFgZ).</summary>
+        /// <summary>The task's list of items to import, the export handler's file (GetTaskSettingsCSVFile).</summary>
         protected string GetDestinationSharePointObjectName()
         {
             return TaskSettingsCSVFile;

@@ -933,7 +933,7 @@ namespace App.Models
             if (IsMetadataModified)
             {
                 // The writer target is set before fy runs.
-                Writer.ISAgWZ = base.oCBFgZ();
+                Writer.ISAgWZ = base.GetTaskSettingsCSVFile();
                 Writer.fy();
                 if (CopyAttachmentsOnSave)
                 {
@@ -2528,7 +2528,7 @@ namespace App.Models
             IEnumerable<string> lines = null;
             try
             {
-                lines = ReadAllLinesFromFile(base.oCBFgZ());
+                lines = ReadAllLinesFromFile(base.GetTaskSettingsCSVFile());
                 string[] values, cacheValues;
                 foreach (string line in lines)
                 {
