@@ -206,7 +206,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     End Class
 
     Partial Public Class AreaRequestResult
-        Public ReadOnly Property iK8E3Z As String
+        Public ReadOnly Property AreaTitle As String
             Get
                 Return AreaName
             End Get

@@ -22,14 +22,14 @@ Public Class SubArea
     End Sub
 
     ''' <summary>
-    ''' iya feeds AreaGuid, iK8E3Z feeds AreaName and iyb feeds AreaUrl.
+    ''' iya feeds AreaGuid, AreaTitle feeds AreaName and iyb feeds AreaUrl.
     ''' </summary>
     Public Sub New(ByVal oCtx As SharePointConnection, ByVal oSite As SharePointWeb, ByVal info As AreaCollectResult)
 
         Me.oCtx = oCtx
         Me.oSite = oSite
         Me.name = info.iya
-        Me.displayName = info.iK8E3Z
+        Me.displayName = info.AreaTitle
         Me.internalName = info.iyb
     End Sub
     Public ReadOnly Property Session() As SharePointConnection

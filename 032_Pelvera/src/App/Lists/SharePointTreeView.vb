@@ -1346,12 +1346,12 @@ Namespace App.Lists
                 Try
                     _processed += 1
                     _tree.processStatusUpdater.CanCancel = True
-                    _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmp() & areaResult.iK8E3Z & ResourceStrings.λ(), CInt(_processed / _tree._progressTotal * 100))
-                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.iK8E3Z, areaResult.iyb)), areaResult.iya, areaResult.iyb, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
+                    _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmp() & areaResult.AreaTitle & ResourceStrings.λ(), CInt(_processed / _tree._progressTotal * 100))
+                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.AreaTitle, areaResult.iyb)), areaResult.iya, areaResult.iyb, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
                     ' Each new area gets a Search placeholder child, so it shows an expand glyph
                     ' and loads on first expand.
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
-                    _newNode.ToolTipText = ResourceStrings.fhb() & areaResult.iyb & ResourceStrings.fmk() & areaResult.iK8E3Z & ResourceStrings.fml() & areaResult.iyb
+                    _newNode.ToolTipText = ResourceStrings.fhb() & areaResult.iyb & ResourceStrings.fmk() & areaResult.AreaTitle & ResourceStrings.fml() & areaResult.iyb
                     ' Nodes are added through Invoke so the tree changes on its own thread.
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
