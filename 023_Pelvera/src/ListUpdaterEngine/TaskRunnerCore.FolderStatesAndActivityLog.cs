@@ -999,7 +999,7 @@ namespace ListUpdaterEngine
                     // Progress is the current batch index ke times NEChGZ plus the share of j1TU1Z
                     // over kf. kf of 0 gives infinity or NaN, and the (int) cast below then gives
                     // an undefined value.
-                    this.Wu0LBZ = (Convert.ToDouble(this.NEChGZ) * this.ke) + ((double)this.j1TU1Z / (double)this.kf);
+                    this.progressPercentage = (Convert.ToDouble(this.NEChGZ) * this.ke) + ((double)this.j1TU1Z / (double)this.kf);
                 }
 
                 string nextPercentage = this.kf.ToString();
@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
                 string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
 
-                this._eventSource.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.Wu0LBZ, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
+                this._eventSource.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.progressPercentage, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
             }
             catch (Exception e)
             {

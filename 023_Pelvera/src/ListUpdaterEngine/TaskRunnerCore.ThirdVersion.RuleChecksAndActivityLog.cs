@@ -739,10 +739,10 @@ namespace ListUpdaterEngine
                     // Overall progress equals the completed share plus this step's percentage
                     // divided by hq. For example, with NEChGZ 2, hp 25, j1TU1Z 50 and hq 4, the
                     // result is 62.5, which is reported as 62.
-                    Wu0LBZ = NEChGZ * hp + (j1TU1Z / (double)hq);
+                    progressPercentage = NEChGZ * hp + (j1TU1Z / (double)hq);
                 }
                 activity = XPmaEZ;
-                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, j1TU1Z, (int)Wu0LBZ);
+                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, j1TU1Z, (int)progressPercentage);
             }
             catch (Exception ex)
             {

@@ -277,13 +277,13 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 // The percentage is recomputed only while mk is set; otherwise the last value of
-                // Wu0LBZ is reused.
+                // progressPercentage is reused.
                 if (mk == true)
                 {
                     // NEChGZ * mi gives the completed-block base and j1TU1Z / mj adds the current
                     // fraction. For example, 2 * 50 + 10 / 40 = 100.25, and the cast below
                     // truncates it to 100.
-                    Wu0LBZ = NEChGZ * mi + (double)j1TU1Z / (double)mj;
+                    progressPercentage = NEChGZ * mi + (double)j1TU1Z / (double)mj;
                 }
 
                 // The path shown in progress is chosen by priority: the physical export path, then
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
                 // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (ZLQ3L == bg.aex())
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)progressPercentage, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)progressPercentage, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {
