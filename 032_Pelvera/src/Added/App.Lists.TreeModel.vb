@@ -295,7 +295,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         ''' <summary>Makes the connected user an administrator of the site collection at siteUrl, or no longer one,
         ''' through the tenant administration site at adminUrl.</summary>
-        Public Sub SEgRPZ(ByVal adminUrl As String, ByVal siteUrl As String, ByVal isSiteAdmin As Boolean)
+        Public Sub SetSiteAdmin(ByVal adminUrl As String, ByVal siteUrl As String, ByVal isSiteAdmin As Boolean)
             Using context As ClientContext = CSOM.CreateClient(adminUrl)
                 Dim user As User = context.Web.CurrentUser
                 context.Load(user)

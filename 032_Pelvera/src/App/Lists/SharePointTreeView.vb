@@ -771,7 +771,7 @@ Namespace App.Lists
                             processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
                             ' The paired call takes the parent node's ddi with the site's ddi; the
                             ' False call below is made only when this True call was.
-                            RequestManager.ModernCollector.SEgRPZ(CType(node.Parent, FolderTreeNode).ddi, node.ddi, True)
+                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).ddi, node.ddi, True)
                         End If
                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnp() & node.ddi & ResourceStrings.λ())
                         If MaxLoadLevel >= SPTreeNodeType.Library Then
@@ -779,7 +779,7 @@ Namespace App.Lists
                         End If
                         If adminAdded Then
                             processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.ddi & ResourceStrings.λ())
-                            RequestManager.ModernCollector.SEgRPZ(CType(node.Parent, FolderTreeNode).ddi, node.ddi, False)
+                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).ddi, node.ddi, False)
                         End If
                         processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), 100)
                     End If
@@ -925,13 +925,13 @@ Namespace App.Lists
                                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
                                         ' Here the pair takes AdminCenterUrl and k8AGo, as in
                                         ' LoadNode, not the parent's ddi used for personal sites.
-                                        RequestManager.ModernCollector.SEgRPZ(AdminCenterUrl, node.k8AGo, True)
+                                        RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.k8AGo, True)
                                         adminAdded = True
                                     End If
                                     LoadFolderContent(node, False)
                                     If adminAdded Then
                                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.ddi & ResourceStrings.λ())
-                                        RequestManager.ModernCollector.SEgRPZ(AdminCenterUrl, node.k8AGo, False)
+                                        RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.k8AGo, False)
                                     End If
                                 Catch ex As Exception
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fng(), ResourceStrings.fnh(), ex.Message)
@@ -1002,17 +1002,17 @@ Namespace App.Lists
                             If Not String.IsNullOrEmpty(adminUrl) Then
                                 credentials = CType(RequestManager.Credentials, System.Net.NetworkCredential)
                                 adminAdded = False
-                                ' When IsSiteCollectionAdmin returns False, SEgRPZ is called with True before the
+                                ' When IsSiteCollectionAdmin returns False, SetSiteAdmin is called with True before the
                                 ' load and with False after it; adminAdded keeps the second call
                                 ' tied to the first. ShowNodeInDetailView and LoadPersonalSite use
                                 ' the same pairing.
                                 If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
                                     adminAdded = True
-                                    RequestManager.ModernCollector.SEgRPZ(adminUrl, node.k8AGo, True)
+                                    RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.k8AGo, True)
                                 End If
                                 LoadFolderContent(node, False)
                                 If adminAdded Then
-                                    RequestManager.ModernCollector.SEgRPZ(adminUrl, node.k8AGo, False)
+                                    RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.k8AGo, False)
                                 End If
                             Else
                                 LoadFolderContent(node, False)
