@@ -272,12 +272,12 @@ namespace Pelvera.SPListX.Exporting
                             }
                         }
                     }
-                    // Q5GFkZ keeps a list for each folder path, with the created date at index 0
+                    // folderTimestamps keeps a list for each folder path, with the created date at index 0
                     // and the modified date at index 1. It is emptied after use so that the dates
                     // are not applied again for the next list.
-                    if (!this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && Q5GFkZ != null && Q5GFkZ.Count() > 0)
+                    if (!this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && folderTimestamps != null && folderTimestamps.Count() > 0)
                     {
-                        foreach (KeyValuePair<string, List<System.DateTime>> entry in Q5GFkZ)
+                        foreach (KeyValuePair<string, List<System.DateTime>> entry in folderTimestamps)
                         {
 
                             if (this.hw.FileOptions.RetainCreatedDate)
@@ -289,7 +289,7 @@ namespace Pelvera.SPListX.Exporting
                                 a.l.dw(entry.Key, entry.Value[1]);
                             }
                         }
-                        Q5GFkZ = new Dictionary<string, List<System.DateTime>>();
+                        folderTimestamps = new Dictionary<string, List<System.DateTime>>();
                     }
                 }
                 catch (System.Exception ex)

@@ -46,9 +46,9 @@ namespace Pelvera.SPListX.Exporting {
                 // rebuilds every ancestor. The else branch runs when the path exists but was not
                 // recorded in jq, and it stops at the first ancestor that is already recorded.
                 if (!a.l.dt(folderPath)) {
-                    // Q5GFkZ is replaced on every call, so it only holds timestamps for the chain
+                    // folderTimestamps is replaced on every call, so it only holds timestamps for the chain
                     // being built now.
-                    Q5GFkZ = new System.Collections.Generic.Dictionary<string, System.Collections.Generic.List<System.DateTime>>();
+                    folderTimestamps = new System.Collections.Generic.Dictionary<string, System.Collections.Generic.List<System.DateTime>>();
                     parentFolder = listItem.__nd8854e557838932bfe799d76();
                     currentFolder = parentFolder;
                     // Walks upward from the item's parent folder until it reaches the folder whose
@@ -90,7 +90,7 @@ namespace Pelvera.SPListX.Exporting {
                             }
                             timestamps.Add(parentFolders[index].__n0fc594b1c5bd7c30c6eac959());
                             timestamps.Add(parentFolders[index].__nd0fc033fe0615cbd05cb88c8());
-                            Q5GFkZ.Add(timestampPath, timestamps);
+                            folderTimestamps.Add(timestampPath, timestamps);
                             timestampPath = timestampPath.Substring(0, timestampPath.LastIndexOf(bg.acq()));
                             index++;
                         }
