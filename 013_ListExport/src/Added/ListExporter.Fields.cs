@@ -610,7 +610,7 @@ namespace ListExport
         private string itemStatusDetail;
         private int itemVersionCount;
         private string itemVersionLabel;
-        private string JQZYnZ = string.Empty;
+        private string lastListUrl = string.Empty;
         private string MetadataPath;
         private string mnq5sZ;
         private int pageMaximumLimit;

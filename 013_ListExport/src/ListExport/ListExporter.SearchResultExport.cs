@@ -49,7 +49,7 @@ namespace ListExport
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
                         // the currentList and ppyWz left by the previous call are reused as they are.
-                        if (this.pv.JQZYnZ == string.Empty || (string.Compare(this.pv.JQZYnZ, this.pv.KSsPu, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.KSsPu.ToLower(), this.pv.JQZYnZ.ToLower() + StringTable.ReadText026())))
+                        if (this.pv.lastListUrl == string.Empty || (string.Compare(this.pv.lastListUrl, this.pv.KSsPu, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.KSsPu.ToLower(), this.pv.lastListUrl.ToLower() + StringTable.ReadText026())))
                         {
 
                             this.pv.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
@@ -154,7 +154,7 @@ namespace ListExport
 
                                     // Remembered so that a later call for the same target skips
                                     // the reconnect check above.
-                                    this.pv.JQZYnZ = this.pv.currentList.__na125081a0ea7a5c88b26f709();
+                                    this.pv.lastListUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
 
                                     // The filter is rebuilt only when at least one of the list,
                                     // folder or item rules applies a condition. ge is cleared
@@ -173,7 +173,7 @@ namespace ListExport
                                 {
                                     if (suppressError == false)
                                     {
-                                        this.pv.JQZYnZ = string.Empty;
+                                        this.pv.lastListUrl = string.Empty;
                                         this.pv.bWxRE = -700;
                                         this.pv.du = StringTable.ReadText033();
                                         this.pv.jt();
@@ -185,7 +185,7 @@ namespace ListExport
                                         this.pv.SaveDataSetFile();
                                     }
                                     else
-                                        this.pv.JQZYnZ = string.Empty;
+                                        this.pv.lastListUrl = string.Empty;
                                 }
                             }
                         }

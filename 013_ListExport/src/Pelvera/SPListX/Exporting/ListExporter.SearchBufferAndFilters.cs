@@ -188,7 +188,7 @@ namespace Pelvera.SPListX.Exporting
             fx = string.Empty;
             IYLp6Z = string.Empty;
             ga = new DataTable();
-            JQZYnZ = string.Empty;
+            lastListUrl = string.Empty;
             gk = b.ar.aab();
             gl = b.ar.aab();
             gm = b.ar.aab();
