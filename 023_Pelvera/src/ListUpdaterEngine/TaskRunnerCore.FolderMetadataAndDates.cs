@@ -425,14 +425,14 @@ namespace ListUpdaterEngine
 					jw++;
 				}
 			}
-			// Each message is recorded with its flag (iq, approvalStatusError, RHTEP, ir, C43qHZ, _modifiedByErrorDescription)
+			// Each message is recorded with its flag (iq, approvalStatusError, RHTEP, ir, _createdByErrorDescription, _modifiedByErrorDescription)
 			// before the item's outcome is decided, so it is reported even when the item is
 			// skipped.
 			SetErrorOrWarningMessage(iq, hj);
 			SetErrorOrWarningMessage(approvalStatusError, qsvqbZ);
 			SetErrorOrWarningMessage(RHTEP, hk);
 			SetErrorOrWarningMessage(ir, hl);
-			SetErrorOrWarningMessage(C43qHZ, rEG4R);
+			SetErrorOrWarningMessage(_createdByErrorDescription, rEG4R);
 			SetErrorOrWarningMessage(_modifiedByErrorDescription, hm);
 			// With no matching row, the prefix chosen depends on whether the item is also being
 			// rejected.

@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
             approvalStatusError = "";
             RHTEP = "";
             ir = "";
-            C43qHZ = "";
+            _createdByErrorDescription = "";
             _modifiedByErrorDescription = "";
             iu = DocKITListManagement12.SPContentApprovalStatusType.Pending;
             iv = "";

@@ -24,7 +24,7 @@ namespace ListUpdaterEngine
                 this.dj = false;
                 string createdBy = "";
                 this.rEG4R = false;
-                this.C43qHZ = "";
+                this._createdByErrorDescription = "";
                 // ix is called with a second argument of true here and false in the modifier
                 // block. A non-empty result skips the whole lookup and goes straight to the
                 // failure branch at the else below.
@@ -195,11 +195,11 @@ namespace ListUpdaterEngine
                     {
                         if (this.dj)
                         {
-                            this.C43qHZ = createdByError;
+                            this._createdByErrorDescription = createdByError;
                         }
                         else
                         {
-                            this.C43qHZ = this.jv(a.y.akb(), createdByError);
+                            this._createdByErrorDescription = this.jv(a.y.akb(), createdByError);
                             this.rEG4R = true;
                         }
                     }
@@ -220,7 +220,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     this.rEG4R = true;
-                    this.C43qHZ = this.jv(a.y.akb(), createdByError);
+                    this._createdByErrorDescription = this.jv(a.y.akb(), createdByError);
                 }
             }
             // This mirrors the creator block, using dx/dw/dz for the values, di for the failure
