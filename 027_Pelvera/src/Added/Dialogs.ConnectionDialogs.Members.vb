@@ -413,8 +413,8 @@ Namespace __ncc4788e0565f8959b622c539
             Return _list.__n44743630dc4ac83e8f128480()
         End Function
 
-        Public Function oTY9vZ() As Boolean
-            Return _list.oTY9vZ()
+        Public Function IsHidden() As Boolean
+            Return _list.IsHidden()
         End Function
 
         Public Function ytPx1Z() As String

@@ -70,7 +70,7 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>Whether the list is hidden.</summary>
-        Public Function oTY9vZ() As Boolean
+        Public Function IsHidden() As Boolean
             Return _list.Hidden
         End Function
 

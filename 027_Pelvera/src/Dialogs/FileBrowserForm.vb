@@ -1026,7 +1026,7 @@ Public Class FileBrowserForm
             shareDirectory.xvePU()
             For Each site As __ncc4788e0565f8959b622c539.__n91f896a55e0fb7e0201555a4 In shareDirectory.GetLists
                 Try
-                    If site.__n44743630dc4ac83e8f128480 = 1 AndAlso Not site.oTY9vZ Then
+                    If site.__n44743630dc4ac83e8f128480 = 1 AndAlso Not site.IsHidden Then
 
 
                         Dim siteNode As New TreeNode(site.ytPx1Z)

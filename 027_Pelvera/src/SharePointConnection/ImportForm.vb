@@ -1011,7 +1011,7 @@ Public Class ImportForm
             For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.GetLists()
                 Try
                     If list.__n44743630dc4ac83e8f128480() = 1 Then
-                        If Not list.oTY9vZ() Then
+                        If Not list.IsHidden() Then
                             child = New TreeNode(list.RpBinZ())
                             child.ImageKey = UiText.dgm()
                             child.SelectedImageKey = UiText.dgm()

@@ -222,11 +222,11 @@ namespace App.Migration
             {
                 if (element.__nc70b9b68fafe49b265fd7b7b() != 117)
                 {
-                    // && binds tighter than ||, so this passes when oTY9vZ() is false, or when the
+                    // && binds tighter than ||, so this passes when IsHidden() is false, or when the
                     // element is type 116 and master page import is set to all pages, or when it
                     // is type 123 and theme import is set to all pages. Type 117 was already
                     // turned away above.
-                    if (!element.oTY9vZ() || element.__nc70b9b68fafe49b265fd7b7b() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.__nc70b9b68fafe49b265fd7b7b() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
+                    if (!element.IsHidden() || element.__nc70b9b68fafe49b265fd7b7b() == 116 && ExportConfig.WebPageOption.MasterPageOption == WebPageOption.WebMasterPageOption.ImportAllPages || element.__nc70b9b68fafe49b265fd7b7b() == 123 && ExportConfig.WebPageOption.ThemeOption == WebPageOption.WebPageThemeOption.ImportAllPages)
                     {
                         // When lists are imported, every element that passed the check above
                         // migrates. Types 116 and 123 first go through te.
