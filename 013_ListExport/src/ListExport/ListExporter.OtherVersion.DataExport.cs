@@ -199,7 +199,7 @@ namespace ListExport
                                         {
                                             string pattern = __n9571a7e38acef1757c493517.AttachmentItem.C5vhlZ(value.ToString());
 
-                                            fieldSetting.pu = ExportConfig.KsvQaZ().ZGeodZ(pattern, UserNameQueryType.Online);
+                                            fieldSetting.pu = ExportConfig.KsvQaZ().ResolveUserName(pattern, UserNameQueryType.Online);
                                         }
                                     }
                                     catch (Exception ex)

@@ -53,7 +53,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>The login name of the web's user or group with that id, the id given as text (.AssignPermissions's role assignment).</summary>
-        public static string ZGeodZ(this SPWeb web, string memberId) => web.QueryUserName(memberId);
+        public static string ResolveUserName(this SPWeb web, string memberId) => web.QueryUserName(memberId);
 
         private static string LastSegment(string url) => url == null ? string.Empty : url.Substring(url.TrimEnd('/').LastIndexOf('/') + 1);
 

@@ -351,7 +351,7 @@ namespace Pelvera.XPlica.Exporting
         public static string __nd32e3d5cfe2500e731783c59(this SPWeb web, string value, UserIDQueryType queryType, ref string loginName) => web.QueryUserID(value, queryType, ref loginName);
         public static string getUserNameOrUserID(this SPWeb web, string value, UserIDQueryType queryType, ref string loginName) => web.QueryUserID(value, queryType, ref loginName);
         /// <summary>The name of the user with that id on the web.</summary>
-        public static string ZGeodZ(this SPWeb web, int memberId) => web.QueryUserName(memberId.ToString());
+        public static string ResolveUserName(this SPWeb web, int memberId) => web.QueryUserName(memberId.ToString());
         /// <summary>The user's name as asked (display name, login ...).</summary>
         public static string GetUserName(this SPWeb web, string value, UserNameQueryType queryType) => web.QueryUserName(value, queryType);
 

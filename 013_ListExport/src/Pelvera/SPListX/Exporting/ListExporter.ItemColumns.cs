@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
 						if (secondUser.Contains(bg.awd()))
 						{
 							string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(secondUser);
-							secondUser = currentList.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+							secondUser = currentList.KsvQaZ().ResolveUserName(loginName, UserNameQueryType.FullName);
 						}
 					}
 					if (values.ContainsKey(bg.М()))
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
 						if (firstUser.Contains(bg.awd()))
 						{
 							string loginName2 = __n39ffb7a14bf91d51421f087a.C5vhlZ(firstUser);
-							firstUser = currentList.KsvQaZ().ZGeodZ(loginName2, UserNameQueryType.FullName);
+							firstUser = currentList.KsvQaZ().ResolveUserName(loginName2, UserNameQueryType.FullName);
 						}
 					}
 				}
@@ -409,7 +409,7 @@ namespace Pelvera.SPListX.Exporting
 									if (obj.ToString().Contains(bg.awd()))
 									{
 										string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(obj.ToString());
-										column.wu = currentList.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+										column.wu = currentList.KsvQaZ().ResolveUserName(loginName, UserNameQueryType.FullName);
 									}
 								}
 								catch (Exception ex3)

@@ -46,7 +46,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             // The member id is resolved against the source list's users, so the mappings below
             // work on a login name and not an id.
-            sourceLoginName = _sourceList.KsvQaZ().ZGeodZ(roleAssignment.MemberId);
+            sourceLoginName = _sourceList.KsvQaZ().ResolveUserName(roleAssignment.MemberId);
 
             // The mappings are tried in order: user, then domain, then e-mail. The first that
             // matches wins. Only user and domain matches record a mapping row.
