@@ -20,7 +20,7 @@ namespace ListUpdaterEngine
 		/// handler.
 		/// </summary>
 		internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails
-			X7xOGZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
+			CreateMissingTermPath(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
 		{
 			Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails termDetails = null;
 			string errorMessage = string.Empty;
@@ -134,7 +134,7 @@ namespace ListUpdaterEngine
 		}
 
 		/// <summary>
-		/// Same prefix walk as X7xOGZ, but it works through spWeb. It also carries the parent of
+		/// Same prefix walk as CreateMissingTermPath, but it works through spWeb. It also carries the parent of
 		/// the last existing term, because the creation call needs both ids.
 		/// </summary>
 		internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 lz(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
@@ -186,7 +186,7 @@ namespace ListUpdaterEngine
 								break;
 							}
 							// This prefix starts with the separator and has no root, unlike
-							// X7xOGZ.
+							// CreateMissingTermPath.
 							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
 							__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.SM2ZYZ(currentPath);
 							if (existingTerm == null)

@@ -32,7 +32,7 @@ namespace ListUpdaterEngine {
                         Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = Sbt2FZ(field, trimmed, lcid);
                         if (term == null && field.CZrFY()) {
                             try {
-                                term = X7xOGZ(field, trimmed);
+                                term = CreateMissingTermPath(field, trimmed);
                             } catch (__n9571a7e38acef1757c493517.QqkTi) {
                                 term = null;
                                 error = string.Concat(u.apn(), trimmed, u.apo());
@@ -132,7 +132,7 @@ namespace ListUpdaterEngine {
                             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = Sbt2FZ(field, label, lcid);
                             if (term == null && field.CZrFY()) {
                                 try {
-                                    term = X7xOGZ(field, label);
+                                    term = CreateMissingTermPath(field, label);
                                 } catch (__n9571a7e38acef1757c493517.QqkTi) {
                                     term = null;
                                     invalid = string.Concat(invalid, label, u.akt());
@@ -310,7 +310,7 @@ namespace ListUpdaterEngine {
         /// when every level already exists. Throws QqkTi for forbidden characters, and
         /// ApplicationException when a lookup or the create fails.
         /// </summary>
-        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails X7xOGZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
+        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails created = null;
             string failure = string.Empty;
             if ((object)field != null && field.CZrFY()) {
@@ -376,7 +376,7 @@ namespace ListUpdaterEngine {
             return created;
         }
         /// <summary>
-        /// Same walk as X7xOGZ, but using the field's own lookup and create calls. The parent
+        /// Same walk as CreateMissingTermPath, but using the field's own lookup and create calls. The parent
         /// starts at Guid.Empty, so a fully missing path is created under that empty id.
         /// </summary>
         internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 ig(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
