@@ -738,7 +738,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					if (item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						h0iKuZ = MetadataFileWriter.SA5KrZ(be.azy(), be.adm(), false);
+						itemUrlColumn = MetadataFileWriter.SA5KrZ(be.azy(), be.adm(), false);
 						hm = MetadataFileWriter.SA5KrZ(be.aab(), be.adm(), false);
 					}
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() != 1)

@@ -435,7 +435,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     if (listInfo.__n44743630dc4ac83e8f128480() != 1)
                     {
-                        h0iKuZ = MetadataFileWriter.SA5KrZ(b.ar.acn(), b.ar.vn(), false);
+                        itemUrlColumn = MetadataFileWriter.SA5KrZ(b.ar.acn(), b.ar.vn(), false);
                         gj = MetadataFileWriter.SA5KrZ(b.ar.Е(), b.ar.vn(), false);
                     }
                     if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() != 1))
@@ -777,7 +777,7 @@ namespace Pelvera.SPListX.Exporting
                             // parent path. If the separator is missing, LastIndexOf returns -1 and
                             // Remove throws, which is caught below.
                             itemPath = itemPath.Remove(itemPath.LastIndexOf(b.ar.vp()));
-                            MetadataFileWriter.SetValue(h0iKuZ, itemPath);
+                            MetadataFileWriter.SetValue(itemUrlColumn, itemPath);
                             if (itemValues.Contains(b.ar.abo()))
                             {
                                 MetadataFileWriter.SetValue(gj, itemValues[b.ar.abo()] != null ? itemValues[b.ar.abo()].ToString() : "");

@@ -38,7 +38,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						ie = MetadataFileWriter.SA5KrZ(bg.afe(), bg.з(), true);
 					}
-					h0iKuZ = MetadataFileWriter.SA5KrZ(bg.brg(), bg.з(), false);
+					itemUrlColumn = MetadataFileWriter.SA5KrZ(bg.brg(), bg.з(), false);
 					ii = MetadataFileWriter.SA5KrZ(bg.awl(), bg.з(), false);
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() != 1)
 					{
@@ -675,11 +675,11 @@ namespace Pelvera.SPListX.Exporting
 							MetadataFileWriter.SetValue(ie, filePath);
 						}
 						// Cuts fileUrl at its last bg.җ() separator, so the parent part goes to
-						// the h0iKuZ column while the full URL already went to ic. If the
+						// the itemUrlColumn column while the full URL already went to ic. If the
 						// separator is absent, LastIndexOf returns -1 and Remove throws, which the
 						// surrounding catch turns into a failed row.
 						fileUrl = fileUrl.Remove(fileUrl.LastIndexOf(bg.җ()));
-						MetadataFileWriter.SetValue(h0iKuZ, fileUrl);
+						MetadataFileWriter.SetValue(itemUrlColumn, fileUrl);
 						if (fieldValues.Contains(bg.auz()))
 						{
 							MetadataFileWriter.SetValue(ii, (fieldValues[bg.auz()] != null) ? fieldValues[bg.auz()].ToString() : "");

@@ -65,7 +65,7 @@ namespace Pelvera.SPListX.Exporting
                 // so nothing more is written for that item.
                 itemURL = itemURL.Remove(itemURL.LastIndexOf(bg.җ()));
 
-                MetadataFileWriter.SetValue(h0iKuZ, itemURL);
+                MetadataFileWriter.SetValue(itemUrlColumn, itemURL);
                
                 // The value comes from the bg.auz() key when present; otherwise the bg.Г() key is
                 // used. A null value in either becomes an empty string.
