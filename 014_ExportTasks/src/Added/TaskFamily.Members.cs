@@ -3,7 +3,7 @@
 // names the engine, the item and its statistics under the names of its versions; each name here hands on to the one
 // the engine and its model hold. Counters that are raised with Interlocked are renamed in the callers to the fields of
 // TransferStatistics (the fullest counters class): the engine keeps one for what was done (crz, Statistics) and one
-// for what is expected (HvrGvZ, Progress); per list they go to the list's record (ExportContext2: ItemTotal seen,
+// for what is expected (ExpectedStatistics, Progress); per list they go to the list's record (ExportContext2: ItemTotal seen,
 // RowCount exported, FolderCount folders, SkippedCount skipped, and the sizes).
 using System.Collections.Concurrent;
 using System.Threading.Tasks;
@@ -198,7 +198,7 @@ namespace ExportTasks
         internal TransferStatistics Statistics => transferStatistics;
 
         /// <summary>What the tasks expect to transfer (versions, attachments and their bytes).</summary>
-        internal TransferStatistics HvrGvZ => expectedStatistics;
+        internal TransferStatistics ExpectedStatistics => expectedStatistics;
 
         internal TransferStatistics Progress => expectedStatistics;
 

@@ -90,7 +90,7 @@ namespace ExportTasks
                 _TotalFileSize = _HyperActionRow.ByteCount;
                 // The size reported by the server is added to the shared totals before any
                 // download, so several downloaders running at once update them atomically.
-                Interlocked.Add(ref _SubTask.Session.HvrGvZ.TotalByteCount, _TotalFileSize);
+                Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _TotalFileSize);
                 Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _TotalFileSize);
 
                 bool fileExists = false;
@@ -378,7 +378,7 @@ namespace ExportTasks
                 // or lower.
                 if ((int)qz.__nb51a80b70327edd44be69cbd() <= 2)
                 {
-                    Interlocked.Add(ref _SubTask.Session.HvrGvZ.TotalByteCount, _FileSize);
+                    Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _FileSize);
                     Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);

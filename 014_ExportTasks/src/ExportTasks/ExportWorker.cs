@@ -54,7 +54,7 @@ namespace ExportTasks
                     fileStatistics.ByteCount = zp.__naca6d4e37debfe7d592652fd();
                     Interlocked.Add(ref task.ExportSettings.ItemDataRecord.TotalSize, fileStatistics.ByteCount);
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
-                    Interlocked.Add(ref task.Session.HvrGvZ.TotalByteCount, fileStatistics.ByteCount);
+                    Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = zp.x4GjlZ();
                     string webUrl = zo.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863();
                     string itemPath = await zo.__n3a21fcf66279c01ec0056d00();

@@ -485,7 +485,7 @@ namespace ExportTasks
 
                 // The expected-download counter is raised by the whole batch up front, before any
                 // download starts.
-                System.Threading.Interlocked.Add(ref this.ti.HvrGvZ.QueuedTally, attachments.Count);
+                System.Threading.Interlocked.Add(ref this.ti.ExpectedStatistics.QueuedTally, attachments.Count);
                 
                 // Downloads run one after another. An exception in any one ends the loop, so the
                 // remaining attachments are not downloaded, and the item is marked failed.

@@ -658,7 +658,7 @@ namespace ExportTasks
 
                         if (Settings.SourceItem.Type == SharePointListExporter.ItemType.Item)
                         {
-                            Interlocked.Add(ref ListExporter.HvrGvZ.TotalByteCount, ResultInfo.Size);
+                            Interlocked.Add(ref ListExporter.ExpectedStatistics.TotalByteCount, ResultInfo.Size);
                         }
 
                         try
