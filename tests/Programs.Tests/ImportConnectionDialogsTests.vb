@@ -152,7 +152,7 @@ Public Class ImportConnectionDialogsTests
             dialog.SetDataService(__ncc4788e0565f8959b622c539.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
             dialog.Show()
             ' The tree's own connection (Shown) is refused; it is connected and its root expanded as LoadRemoteTree does.
-            dialog.RemoteTree.MqhWXZ(manager)
+            dialog.RemoteTree.SetConnection(manager)
             dialog.RemoteTree.GC2DiZ(SiteUrl)
             dialog.RemoteTree.JCBgP()
             WaitFor(Function() dialog.RemoteTree.Nodes.Count > 0)

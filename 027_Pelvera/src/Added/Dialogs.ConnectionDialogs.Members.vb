@@ -468,7 +468,7 @@ Namespace __n4048d5bc801d08858d6bc65e
     Public Class RemoteTreeView
         Inherits DestinationTreeControl
 
-        Public Shadows Sub MqhWXZ(ByVal connection As HttpRequestManager)
+        Public Shadows Sub SetConnection(ByVal connection As HttpRequestManager)
             RequestManager = connection
         End Sub
 

@@ -132,7 +132,7 @@ Namespace __n4048d5bc801d08858d6bc65e
         Inherits Pelvera.SharePoint.Remoting.UI.SPTreeView
 
         ''' <summary>The connection of the destination web (its request manager).</summary>
-        Public Sub MqhWXZ(ByVal connection As Pelvera.Dockit.WebRequestManager)
+        Public Sub SetConnection(ByVal connection As Pelvera.Dockit.WebRequestManager)
             RequestManager = If(connection Is Nothing, Nothing, connection.Connection)
         End Sub
 

@@ -991,7 +991,7 @@ Public Class FileBrowserForm
                     shareDirectory.hSw5eZ, ActivityExport.bs.ble, dataService.GetSite.__ne90779729c086af126f91273, Nothing)
 
 
-            RemoteTree.MqhWXZ(connection)
+            RemoteTree.SetConnection(connection)
             RemoteTree.GC2DiZ(dataService.GetSite.__n9ebc962ef89a3d498e5b5697.Trim)
             RemoteTree.JCBgP()
             RemoteTree.Select()

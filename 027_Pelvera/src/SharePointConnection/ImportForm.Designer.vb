@@ -559,7 +559,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.FzLDM(True)
         Me.DestinationTreeView.Location = New System.Drawing.Point(0, 0)
         Me.DestinationTreeView.Name = TaskWizard.UiText.dkd()
-        Me.DestinationTreeView.MqhWXZ(Nothing)
+        Me.DestinationTreeView.SetConnection(Nothing)
         Me.DestinationTreeView.GC2DiZ(Nothing)
         Me.DestinationTreeView.RtmUD(Nothing)
         Me.DestinationTreeView.__n27e03bbd2377fa512d8f760a(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)

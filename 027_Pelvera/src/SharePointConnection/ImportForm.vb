@@ -963,7 +963,7 @@ Public Class ImportForm
     Private Sub LoadDestinationTreeView()
 
         Try
-            DestinationTreeView.MqhWXZ(_web.RequestManager)
+            DestinationTreeView.SetConnection(_web.RequestManager)
             ' TrimEnd removes every trailing slash, so ".../site//" becomes ".../site".
             DestinationTreeView.GC2DiZ(_taskSettings.GetSite().__n9ebc962ef89a3d498e5b5697().Trim().TrimEnd("/"c))
             DestinationTreeView.JCBgP()
