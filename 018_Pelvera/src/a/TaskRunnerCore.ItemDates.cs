@@ -707,7 +707,7 @@ namespace a
 
         /// <summary>
         /// Works out the list item created date into YU5yFZ and the modified date into ha. It reads
-        /// property values from RRfUNZ; listItem is not read here. Created results go to gy and
+        /// property values from itemPropertyValues; listItem is not read here. Created results go to gy and
         /// RHTEP, modified results to gz and ir, the same fields the folder method uses.
         /// </summary>
         private void SetListItemDates(Pelvera.SharePoint.Remoting.SPListItem listItem)
@@ -736,14 +736,14 @@ namespace a
                             // stands on entry. Nothing is read from the server.
                             if (jt.E8jkU.TryGetValue(bo.aus(), out createdField))
                             {
-                                if (createdField != null && (RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)] != null))
+                                if (createdField != null && (itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)] != null))
                                 {
 
                                     try
                                     {
                                         // TryParse failure sets l1yHZ to MinValue without a
                                         // message.
-                                        System.DateTime.TryParse(RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out l1yHZ);
+                                        System.DateTime.TryParse(itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out l1yHZ);
                                     }
                                     catch (System.Exception ex)
                                     {
@@ -899,13 +899,13 @@ namespace a
                             // Nothing is read from the server.
                             if (jt.E8jkU.TryGetValue(bo.aut(), out modifiedField))
                             {
-                                if (modifiedField != null && (RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null))
+                                if (modifiedField != null && (itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null))
                                 {
 
                                     try
                                     {
                                         // A failed TryParse sets hb to MinValue without a message.
-                                        System.DateTime.TryParse(RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)].ToString(), out hb);
+                                        System.DateTime.TryParse(itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)].ToString(), out hb);
                                     }
                                     catch (System.Exception ex)
                                     {
