@@ -416,7 +416,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 searchServiceType = SearchServiceType.FAST;
                                 this.js = ju.__n7ed5691269936f9d224384a6();
-                                this.FgQFUZ = ju.Vfd1ZZ();
+                                this.scopeDisplayGroups = ju.Vfd1ZZ();
                             }
                             else if (ju.__ne4e49f9f48beede450bd055a() == SearchServiceType.STSADM)
                             {
@@ -430,9 +430,9 @@ namespace Pelvera.SPListX.Exporting
                                     // Failing to load the metadata or scopes is ignored on purpose
                                     // here, so the search can go on without them.
                                     this.js = ju.__n7ed5691269936f9d224384a6();
-                                    this.FgQFUZ = ju.Vfd1ZZ();
+                                    this.scopeDisplayGroups = ju.Vfd1ZZ();
                                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
-                                        bg.ama(), bg.ant(), new object[] { this.FgQFUZ.__nf39aa3e85a3b7f8f08a00fcd().ToString(), this.js.__nf39aa3e85a3b7f8f08a00fcd().ToString() });
+                                        bg.ama(), bg.ant(), new object[] { this.scopeDisplayGroups.__nf39aa3e85a3b7f8f08a00fcd().ToString(), this.js.__nf39aa3e85a3b7f8f08a00fcd().ToString() });
                                 }
                                 catch (System.Exception)
                                 {
@@ -486,7 +486,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n03907e2e682faa1a98fe681b(
                             rule, this.js,
-                            this.FgQFUZ, ref this.QxJ9h, hw.SearchRuleSettings.PropertyCollection));
+                            this.scopeDisplayGroups, ref this.QxJ9h, hw.SearchRuleSettings.PropertyCollection));
                     }
                     else if (serviceType == SearchServiceType.STSADM)
                     {
@@ -496,7 +496,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.JGBmp(
                             rule, this.js,
-                            this.FgQFUZ, ref this.QxJ9h, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
+                            this.scopeDisplayGroups, ref this.QxJ9h, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                     }
                 }
                 else
@@ -504,7 +504,7 @@ namespace Pelvera.SPListX.Exporting
                     rule.WebUrl = webUrl;
                     this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n618e39e3415f0a516f85d333(
                         rule, this.js,
-                        this.FgQFUZ, ref this.QxJ9h, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
+                        this.scopeDisplayGroups, ref this.QxJ9h, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                 }
             }
             catch (Exception ex)
@@ -655,7 +655,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The match ignores case. The scope name is taken from the server's spelling, and
                 // if several groups match, the last one found is used.
-                foreach (__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopeDisplayGroup in this.FgQFUZ)
+                foreach (__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopeDisplayGroup in this.scopeDisplayGroups)
                 {
                     if (string.Compare(scopeDisplayGroup.ytPx1Z(), hw.SearchRuleSettings.Scope, StringComparison.InvariantCultureIgnoreCase) == 0)
                     {
