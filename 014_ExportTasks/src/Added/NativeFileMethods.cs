@@ -94,7 +94,7 @@ namespace d
         internal static extern uint GetFileAttributesW(string lpFileName);
 
         [DllImport("kernel32.dll", EntryPoint = "GetFileAttributesW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern uint C5RvbZ(string lpFileName);
+        internal static extern uint GetFileAttributes(string lpFileName);
 
         [DllImport("kernel32.dll", CharSet = CharSet.Unicode, SetLastError = true)]
         internal static extern uint GetShortPathNameW(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);

@@ -634,7 +634,7 @@ namespace FileSystem
                     var file = ToExtendedPath(filepath);
                     // A file exists when the attribute query does not return the sentinel value
                     // kz.
-                    return ret = NativeFileMethods.C5RvbZ(file) != NativeFileMethods.kz;
+                    return ret = NativeFileMethods.GetFileAttributes(file) != NativeFileMethods.kz;
                 }
             }
             catch (Exception ex)

@@ -79,7 +79,7 @@ namespace App.IO
 			bool flag;
 			if (path.Length >= global::g.NativeMethods.ku)
 			{
-				FileAttributes fileAttributes = global::g.NativeMethods.C5RvbZ(LongPathNative.ToExtendedPath(path));
+				FileAttributes fileAttributes = global::g.NativeMethods.GetFileAttributes(LongPathNative.ToExtendedPath(path));
 				return fileAttributes.HasFlag(FileAttributes.System);
 			}
 			// Null, empty and whitespace paths are treated as not being system directories.
@@ -103,7 +103,7 @@ namespace App.IO
 					}
 					catch (Exception)
 					{
-						FileAttributes fileAttributes = global::g.NativeMethods.C5RvbZ(LongPathNative.ToExtendedPath(path));
+						FileAttributes fileAttributes = global::g.NativeMethods.GetFileAttributes(LongPathNative.ToExtendedPath(path));
 						return fileAttributes.HasFlag(FileAttributes.System);
 					}
 					finally

@@ -51,7 +51,7 @@ namespace App.IO
                 FileAttributes Fa;
                 // This call throws when FilePath is null, because Length is read before any null
                 // check.
-                Fa = NativeMethods.C5RvbZ(LongPathNative.ToExtendedPath(FilePath));
+                Fa = NativeMethods.GetFileAttributes(LongPathNative.ToExtendedPath(FilePath));
                 return Fa.HasFlag(System.IO.FileAttributes.System);
             }
 

@@ -292,7 +292,7 @@ namespace App.IO
 		{
 			// A value of -1 is the native failure marker, and the reason is read from the last
 			// Win32 error.
-			attributes = g.NativeMethods.C5RvbZ(path);
+			attributes = g.NativeMethods.GetFileAttributes(path);
 			if (attributes == (FileAttributes)(-1))
 			{
 				return Marshal.GetLastWin32Error();

@@ -66,7 +66,7 @@ namespace g
         internal static extern uint LHVef(string lpFileName, uint nBufferLength, StringBuilder lpBuffer, IntPtr lpFilePart);
 
         [DllImport("kernel32.dll", EntryPoint = "GetFileAttributesW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern FileAttributes C5RvbZ(string lpFileName);
+        internal static extern FileAttributes GetFileAttributes(string lpFileName);
 
         [DllImport("kernel32.dll", EntryPoint = "CreateDirectoryW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
