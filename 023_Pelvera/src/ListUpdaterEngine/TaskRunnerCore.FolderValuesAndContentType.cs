@@ -504,9 +504,9 @@ namespace ListUpdaterEngine
 
 		private void rZnm3Z(string contentTypeKey, ContentTypeSource source)
 		{
-			if (!gs.zDm7vZ.ContainsKey(contentTypeKey))
+			if (!gs.ContentTypeSources.ContainsKey(contentTypeKey))
 			{
-				gs.zDm7vZ.Add(contentTypeKey, source);
+				gs.ContentTypeSources.Add(contentTypeKey, source);
 			}
 		}
 

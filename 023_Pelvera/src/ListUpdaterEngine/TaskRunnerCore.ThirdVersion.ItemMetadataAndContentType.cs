@@ -42,14 +42,14 @@ namespace ListUpdaterEngine {
         
         /// <summary>
         /// The first source registered for a content type name is kept, and later calls with the
-        /// same name are ignored. The lookup is case-sensitive unless zDm7vZ was created with a
+        /// same name are ignored. The lookup is case-sensitive unless ContentTypeSources was created with a
         /// comparer.
         /// </summary>
         private void AddContentTypeSource(string contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource source)
         {
-            if ((this.fp.zDm7vZ.ContainsKey(contentTypeName) == false))
+            if ((this.fp.ContentTypeSources.ContainsKey(contentTypeName) == false))
             {
-                this.fp.zDm7vZ.Add(contentTypeName, source);
+                this.fp.ContentTypeSources.Add(contentTypeName, source);
             }
         }
         

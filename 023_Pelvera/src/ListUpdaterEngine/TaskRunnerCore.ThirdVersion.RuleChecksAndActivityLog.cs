@@ -1116,7 +1116,7 @@ namespace ListUpdaterEngine
                     {
                         // External content types are added on every call, including when the pair
                         // already existed.
-                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in fp.zDm7vZ)
+                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in fp.ContentTypeSources)
                         {
                             gv.AddExternalContentTypeRow(exLibRow, cts.Key, (int)cts.Value);
                         }
