@@ -246,9 +246,9 @@ namespace a
                 py(sourceFolder.AbsoluteUrl);
                 gt = false;
 
-                string folderName = uUa1CZ(sourceFolder.Name);
+                string folderName = CleanFolderName(sourceFolder.Name);
 
-                // The target URL is built from the parent's URL plus the name returned by uUa1CZ,
+                // The target URL is built from the parent's URL plus the name returned by CleanFolderName,
                 // not from the raw source name.
                 string folderUrl = targetParent.FolderUrl + bo.Ό() + folderName;
                 targetFolder = ju.GetFastFolder(folderName, folderUrl);

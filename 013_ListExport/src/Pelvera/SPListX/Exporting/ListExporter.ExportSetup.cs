@@ -107,11 +107,11 @@ namespace Pelvera.SPListX.Exporting
                     {
                         listUrl = listUrl.Substring(0, listUrl.LastIndexOf(bg.җ()));
                     }
-                    // Takes the last path segment of the list URL as the folder name, after uUa1CZ
+                    // Takes the last path segment of the list URL as the folder name, after CleanFolderName
                     // has cleaned it. If the name is empty, no list folder is added, even when
                     // createListFolder is set.
                     folderName = listUrl.Substring(listUrl.LastIndexOf(bg.җ()) + 1);
-                    folderName = uUa1CZ(folderName);
+                    folderName = CleanFolderName(folderName);
                     folderPath = exportPath;
                     if (createListFolder && (folderName.Length > 0)) folderPath = System.IO.Path.Combine(folderPath, folderName);
                     this.kr = bg.aov();

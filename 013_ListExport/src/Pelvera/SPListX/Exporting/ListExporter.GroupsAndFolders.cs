@@ -273,7 +273,7 @@ namespace Pelvera.SPListX.Exporting
                     if (sourceUrl.EndsWith(b.ar.vp()))
                         sourceUrl = sourceUrl.Substring(0, sourceUrl.LastIndexOf(b.ar.vp()));
                     folderName = sourceUrl.Substring(sourceUrl.LastIndexOf(b.ar.vp()) + 1);
-                    folderName = uUa1CZ(folderName);
+                    folderName = CleanFolderName(folderName);
                     targetPath = destinationPath;
                     if (createSubFolder && folderName.Length > 0)
                         targetPath = System.IO.Path.Combine(targetPath, folderName);

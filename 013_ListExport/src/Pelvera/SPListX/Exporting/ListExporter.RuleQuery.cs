@@ -102,7 +102,7 @@ namespace Pelvera.SPListX.Exporting
                     // takes the whole string as the folder name.
                     if (listRootFolderPath.EndsWith(be.afq())) { listRootFolderPath = listRootFolderPath.Substring(0, listRootFolderPath.LastIndexOf(be.afq())); }
                     string folderNameExportItem = listRootFolderPath.Substring(listRootFolderPath.LastIndexOf(be.afq()) + 1);
-                    folderNameExportItem = uUa1CZ(folderNameExportItem);
+                    folderNameExportItem = CleanFolderName(folderNameExportItem);
                     saveDirectory = exportDirectory;
                     // An empty sanitised name leaves the item in the export directory itself.
                     if (createItemFolder && folderNameExportItem.Length > 0)
