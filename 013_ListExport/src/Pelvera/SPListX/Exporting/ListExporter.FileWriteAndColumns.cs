@@ -730,7 +730,7 @@ namespace Pelvera.SPListX.Exporting
             // a row is written.
             if (MetadataFileWriter == null)
             {
-                qeT5FZ(listInfo, listId);
+                WriteListMetadataFile(listInfo, listId);
             }
             try
             {

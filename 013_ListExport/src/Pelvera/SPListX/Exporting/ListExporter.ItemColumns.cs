@@ -635,7 +635,7 @@ namespace Pelvera.SPListX.Exporting
 			// the column handles used below.
 			if (MetadataFileWriter == null)
 			{
-				qeT5FZ(context, guid, "");
+				WriteListMetadataFile(context, guid, "");
 			}
 			try
 			{

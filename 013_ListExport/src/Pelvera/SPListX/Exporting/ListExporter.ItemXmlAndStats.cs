@@ -16,7 +16,7 @@ namespace Pelvera.SPListX.Exporting
             // The writer is created lazily on first use for this item.
             if (MetadataFileWriter == null)
             {
-                qeT5FZ(provider, lItemId, "");
+                WriteListMetadataFile(provider, lItemId, "");
             }
             try
             {

@@ -20,7 +20,7 @@ namespace Pelvera.SPListX.Exporting
     {
         #region "Metadata Export"
 
-       private void qeT5FZ(ExportList p_list)
+       private void WriteListMetadataFile(ExportList p_list)
         {
             String metadataFilePath = "";
             if (this.fz.Metadata.CreateMetadataFile)
