@@ -94,7 +94,7 @@ namespace FileSystem
                         fileaccess = (NativeFileMethods.FileAccess)(NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write);
                     // The FileMode value is cast directly to the native creation disposition. The
                     // opened file is not shared with any other opener.
-                    FileHandle = NativeFileMethods.YDxSdZ(ToExtendedPath(filepath),
+                    FileHandle = NativeFileMethods.CreateFile(ToExtendedPath(filepath),
                          fileaccess,
                          NativeFileMethods.FileShare.None,
                          IntPtr.Zero,
@@ -154,7 +154,7 @@ namespace FileSystem
                     else
                         ofileaccess = (NativeFileMethods.FileAccess)(NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write);
 
-                    FileHandle = NativeFileMethods.YDxSdZ(ToExtendedPath(filepath),
+                    FileHandle = NativeFileMethods.CreateFile(ToExtendedPath(filepath),
                          ofileaccess,
                          NativeFileMethods.FileShare.None,
                          IntPtr.Zero,
@@ -439,7 +439,7 @@ namespace FileSystem
         /// </summary>
         private static void OpenExistingHandle(string filepath, ref SafeFileHandle sHadle)
         {
-            sHadle = NativeFileMethods.YDxSdZ(
+            sHadle = NativeFileMethods.CreateFile(
                 ToExtendedPath(filepath),
                 (NativeFileMethods.FileAccess)(NativeFileMethods.FileAccess.Read | NativeFileMethods.FileAccess.Write),
                 NativeFileMethods.FileShare.Read | NativeFileMethods.FileShare.Write,
