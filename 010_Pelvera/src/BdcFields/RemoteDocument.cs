@@ -780,7 +780,7 @@ namespace BdcFields
                     try
                     {
                         // The term search limit comes from the site context.
-                        termLimit = field.Context.eMccXZ;
+                        termLimit = field.Context.TermLimit;
 
                         termText = value.Trim();
                         value = String.Empty;
@@ -957,7 +957,7 @@ namespace BdcFields
 
                     try
                     {
-                        termLimit = field.Context.eMccXZ;
+                        termLimit = field.Context.TermLimit;
 
                         termsText = value.Trim();
                         value = String.Empty;
@@ -1311,7 +1311,7 @@ namespace BdcFields
                 canCreate = true;
                 hasInvalidCharacters = false;
 
-                int termLimit = field.Context.eMccXZ;
+                int termLimit = field.Context.TermLimit;
 
                 try
                 {

@@ -940,7 +940,7 @@ namespace BdcFields
 
                     try
                     {
-                        termOption = field.Context.eMccXZ;
+                        termOption = field.Context.TermLimit;
 
                         termText = value.Trim();
                         value = string.Empty;
@@ -1105,7 +1105,7 @@ namespace BdcFields
 
                     try
                     {
-                        termOption = field.Context.eMccXZ;
+                        termOption = field.Context.TermLimit;
 
                         termsText = value.Trim();
                         value = string.Empty;

@@ -37,7 +37,7 @@ namespace BdcFields
         }
 
         /// <summary>The most terms a lookup of a label returns.</summary>
-        internal int eMccXZ
+        internal int TermLimit
         {
             get { return TermResultCollectionSize; }
         }
