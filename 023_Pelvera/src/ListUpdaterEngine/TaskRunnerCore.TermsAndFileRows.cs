@@ -81,7 +81,7 @@ namespace ListUpdaterEngine
 							// The prefix is searched under the root from KQ05a(). lz builds the
 							// same prefix without a root.
 							currentPath = spWeb.KQ05a() + b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
-							Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails existingTerm = Sbt2FZ(spWeb, currentPath, lcid);
+							Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails existingTerm = FindTerm(spWeb, currentPath, lcid);
 							if (existingTerm == null)
 							{
 								// Everything from the first missing segment on is handed over for

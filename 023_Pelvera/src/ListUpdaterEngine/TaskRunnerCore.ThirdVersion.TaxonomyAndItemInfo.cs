@@ -29,7 +29,7 @@ namespace ListUpdaterEngine {
                     if (trimmed.IndexOf(';') > 0) {
                         error = string.Concat(u.apm(), field.ytPx1Z(), u.ajk());
                     } else if (fs != null && fs.axc) {
-                        Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = Sbt2FZ(field, trimmed, lcid);
+                        Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = FindTerm(field, trimmed, lcid);
                         if (term == null && field.CZrFY()) {
                             try {
                                 term = CreateMissingTermPath(field, trimmed);
@@ -129,7 +129,7 @@ namespace ListUpdaterEngine {
                         // the rest.
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
-                            Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = Sbt2FZ(field, label, lcid);
+                            Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = FindTerm(field, label, lcid);
                             if (term == null && field.CZrFY()) {
                                 try {
                                     term = CreateMissingTermPath(field, label);
@@ -235,7 +235,7 @@ namespace ListUpdaterEngine {
         /// when nothing matches or when any lookup step throws. With several same-named terms and
         /// no path, the first one returned wins.
         /// </summary>
-        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails Sbt2FZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termText, int lcid) {
+        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails FindTerm(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termText, int lcid) {
             string text = string.Empty;
             bool hasPath = false;
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails match = null;
@@ -343,10 +343,10 @@ namespace ListUpdaterEngine {
                             break;
                         }
                         // Each prefix is rooted at the field's root value, so level i is looked up
-                        // as root/parts[0..i]. This must use the same separator as Sbt2FZ splits
+                        // as root/parts[0..i]. This must use the same separator as FindTerm splits
                         // on.
                         string partialPath = string.Concat(field.KQ05a(), u.apc(), string.Join(u.apc(), parts, 0, index + 1));
-                        Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails existing = Sbt2FZ(field, partialPath, lcid);
+                        Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails existing = FindTerm(field, partialPath, lcid);
                         if (existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
                             break;
