@@ -410,7 +410,7 @@ Partial Public Class ActivityLogViewerForm
 
     Private Sub ClearGrid()
         If LogGrid.InvokeRequired Then
-            GridUpdateHelper.KSrfOZ(LogGrid)
+            GridUpdateHelper.ClearRows(LogGrid)
         Else
             LogGrid.Rows.Clear()
         End If
@@ -435,7 +435,7 @@ Partial Public Class ActivityLogViewerForm
             ' This is called with the grid handle before loading and with IntPtr.Zero in the
             ' Finally. Keep the pair so the second call runs even when loading fails.
             GridUpdateHelper.LockWindowPainting(LogGrid.Handle)
-            GridUpdateHelper.KSrfOZ(LogGrid)
+            GridUpdateHelper.ClearRows(LogGrid)
 
             ' Invoke runs the column reset on the grid's thread and waits for it to finish before
             ' any rows are added.
@@ -557,7 +557,7 @@ Partial Public Class ActivityLogViewerForm
             ' reset together.
             currentRowIndex = 0
             rowCount = 0
-            GridUpdateHelper.KSrfOZ(LogGrid)
+            GridUpdateHelper.ClearRows(LogGrid)
             hiddenRowsTable.Clear()
 
         Catch ex As Exception

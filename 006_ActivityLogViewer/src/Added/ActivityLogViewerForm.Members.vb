@@ -75,7 +75,7 @@ Namespace Core
 
     Partial Public NotInheritable Class GridUpdateHelper
 
-        Public Shared Sub KSrfOZ(ByVal grid As DataGridView)
+        Public Shared Sub ClearRows(ByVal grid As DataGridView)
             DocumentTools.DataGridHelper.ClearRows(grid)
         End Sub
 

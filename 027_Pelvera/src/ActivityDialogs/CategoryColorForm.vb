@@ -45,7 +45,7 @@ Public Class CategoryColorForm
             Dim catFile As String = Contracts.AppPaths.__ne67bd8d3412cf0657045c596()
             Contracts.GridHelper.Sz1ySZ(CategoriesGrid)
             If CategoriesGrid.InvokeRequired Then
-                Contracts.GridHelper.KSrfOZ(CategoriesGrid)
+                Contracts.GridHelper.ClearRows(CategoriesGrid)
             Else
                 CategoriesGrid.Rows.Clear()
             End If

@@ -34,7 +34,7 @@ Namespace Contracts
         End Sub
 
         ''' <summary>Clears the rows on the grid's own thread.</summary>
-        Public Shared Sub KSrfOZ(ByVal grid As DataGridView)
+        Public Shared Sub ClearRows(ByVal grid As DataGridView)
             DataGridHelper.ClearRows(grid)
         End Sub
 
