@@ -10,9 +10,9 @@ namespace Converters
         /// <summary>A column value without the lists web service's "id;#" tag (ValueConverter.Normalize).</summary>
         internal static string __n980cb59d964d9ae4a815a331(string value) => ValueConverter.Normalize(value);
 
-        internal static string KO83yZ(string url) => UrlHelper.BuildKey(url);
+        internal static string BuildKey(string url) => UrlHelper.BuildKey(url);
 
-        internal static string KO83yZ(System.Uri webUri, string url) => UrlHelper.BuildKey(webUri, url);
+        internal static string BuildKey(System.Uri webUri, string url) => UrlHelper.BuildKey(webUri, url);
 
         internal static string __n19ceaad96a94e71dafd50010(string text) => UrlHelper.Encode(text);
     }

@@ -68,7 +68,7 @@ namespace ExportTasks
                         DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { StringTable.ReadText278() });
                         return;
                     }
-                    itemUrl = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(new Uri(webUrl), itemPath);
+                    itemUrl = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(webUrl), itemPath);
                     // If itemUrl has no '/', LastIndexOf returns -1 and Substring throws. The
                     // outer catch handles that and the version is not recorded.
                     fileStatistics.Path = itemUrl?.Substring(0, itemUrl.LastIndexOf('/')) ?? string.Empty;
