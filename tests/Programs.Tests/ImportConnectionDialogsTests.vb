@@ -153,7 +153,7 @@ Public Class ImportConnectionDialogsTests
             dialog.Show()
             ' The tree's own connection (Shown) is refused; it is connected and its root expanded as LoadRemoteTree does.
             dialog.RemoteTree.SetConnection(manager)
-            dialog.RemoteTree.GC2DiZ(SiteUrl)
+            dialog.RemoteTree.SetRootUrl(SiteUrl)
             dialog.RemoteTree.JCBgP()
             WaitFor(Function() dialog.RemoteTree.Nodes.Count > 0)
             dialog.RemoteTree.Nodes(0).Expand()

@@ -136,7 +136,7 @@ Namespace __n4048d5bc801d08858d6bc65e
             RequestManager = If(connection Is Nothing, Nothing, connection.Connection)
         End Sub
 
-        Public Sub GC2DiZ(ByVal siteUrl As String)
+        Public Sub SetRootUrl(ByVal siteUrl As String)
             RootUrl = siteUrl
         End Sub
 

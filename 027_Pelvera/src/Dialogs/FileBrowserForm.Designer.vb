@@ -575,7 +575,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.Location = New System.Drawing.Point(0, 0)
         Me.RemoteTree.Name = Strings2.hlu()
         Me.RemoteTree.SetConnection(Nothing)
-        Me.RemoteTree.GC2DiZ(Nothing)
+        Me.RemoteTree.SetRootUrl(Nothing)
         Me.RemoteTree.RtmUD(Nothing)
         Me.RemoteTree.__n27e03bbd2377fa512d8f760a(CType(0, Pelvera.SharePoint.Remoting.Search.SearchServiceType))
         Me.RemoteTree.SelectedImageIndex = 0

@@ -992,7 +992,7 @@ Public Class FileBrowserForm
 
 
             RemoteTree.SetConnection(connection)
-            RemoteTree.GC2DiZ(dataService.GetSite.__n9ebc962ef89a3d498e5b5697.Trim)
+            RemoteTree.SetRootUrl(dataService.GetSite.__n9ebc962ef89a3d498e5b5697.Trim)
             RemoteTree.JCBgP()
             RemoteTree.Select()
             ExpandRemoteRoot(RemoteTree)

@@ -560,7 +560,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.Location = New System.Drawing.Point(0, 0)
         Me.DestinationTreeView.Name = TaskWizard.UiText.dkd()
         Me.DestinationTreeView.SetConnection(Nothing)
-        Me.DestinationTreeView.GC2DiZ(Nothing)
+        Me.DestinationTreeView.SetRootUrl(Nothing)
         Me.DestinationTreeView.RtmUD(Nothing)
         Me.DestinationTreeView.__n27e03bbd2377fa512d8f760a(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)
         Me.DestinationTreeView.SelectedImageIndex = 0
