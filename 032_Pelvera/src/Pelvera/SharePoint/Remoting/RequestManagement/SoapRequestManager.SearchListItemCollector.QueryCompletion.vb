@@ -13,7 +13,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private adx As HttpRequestManager
             Private OdhI7Z As QueryService
             Private aee As XmlNodeList
-            Private zheMJZ As XmlNode
+            Private _countNode As XmlNode
             Private _totalAvailable As Long
             Private aeh As Long
             Private vedGhZ As Long
@@ -161,9 +161,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 ' Each TotalAvailable node overwrites the count, so the last
                                 ' numeric one wins. A non-numeric node is logged and leaves the
                                 ' earlier value; for example, "120" then "abc" gives 120.
-                                For Each Me.zheMJZ In Me.aee
+                                For Each Me._countNode In Me.aee
                                     Try
-                                        Me._totalAvailable = CLng(Me.zheMJZ.InnerText)
+                                        Me._totalAvailable = CLng(Me._countNode.InnerText)
                                         Me.EpQHT.SearchQuery.Count = CStr(Me._totalAvailable)
                                     Catch ex As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Processing count node list", ex.Message)

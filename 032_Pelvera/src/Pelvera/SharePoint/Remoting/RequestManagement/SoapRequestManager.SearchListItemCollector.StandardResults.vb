@@ -125,9 +125,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             isMatch = (Not (Me.aee) Is Nothing)
                             If isMatch Then
                                 For Each countNode As XmlNode In Me.aee
-                                    Me.zheMJZ = countNode
+                                    Me._countNode = countNode
                                     Try
-                                        Me._totalAvailable = CLng(Me.zheMJZ.InnerText)
+                                        Me._totalAvailable = CLng(Me._countNode.InnerText)
                                         Me.EpQHT.SearchQuery.Count = CStr(Me._totalAvailable)
 
                                     Catch ex As Exception
