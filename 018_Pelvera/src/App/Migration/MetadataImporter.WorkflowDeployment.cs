@@ -28,7 +28,7 @@ namespace App.Migration
                     Web web = clientContext.Web;
                     foreach (WorkflowInfo workflow in workflows)
                     {
-                        Guid definitionId = workflow.xwR2HZ;
+                        Guid definitionId = workflow.DefinitionId;
                         // A new subscription object is made for each workflow, so values set for
                         // an earlier workflow never reach a later one.
                         workflowSubscription = new WorkflowSubscription(clientContext);
@@ -177,7 +177,7 @@ namespace App.Migration
                                                     }
                                                 }
                                             }
-                                            workflowSubscription.DefinitionId = workflow.xwR2HZ;
+                                            workflowSubscription.DefinitionId = workflow.DefinitionId;
                                             workflowSubscription.Name = workflow.ZB6zO;
                                             workflowSubscription.Enabled = workflow.QResx;
                                             workflowSubscription.EventTypes = workflow.D388Z;
@@ -319,7 +319,7 @@ namespace App.Migration
                                             }
                                             try
                                             {
-                                                workflowSubscription.DefinitionId = workflow.xwR2HZ;
+                                                workflowSubscription.DefinitionId = workflow.DefinitionId;
                                                 workflowSubscription.Name = workflow.ZB6zO;
                                                 workflowSubscription.Enabled = workflow.QResx;
                                                 workflowSubscription.EventTypes = workflow.D388Z;
@@ -406,7 +406,7 @@ namespace App.Migration
                     using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.KsvQaZ().__n35486bd99d56c30be7b46863()))
                     {
                         Web web = clientContext.Web;
-                        Guid definitionId = workflow.xwR2HZ;
+                        Guid definitionId = workflow.DefinitionId;
                         // The key is the definition id as a string with Strings.bsc() removed. It
                         // is used only to track which definitions have already been handled.
                         string key = definitionId.ToString().Replace(Strings.bsc(), string.Empty);
@@ -445,7 +445,7 @@ namespace App.Migration
                                         WorkflowDefinition workflowDefinition = new WorkflowDefinition(clientContext);
                                         workflowDefinition.Description = workflow.dyi;
                                         workflowDefinition.DisplayName = workflow.dyh;
-                                        workflowDefinition.Id = workflow.xwR2HZ;
+                                        workflowDefinition.Id = workflow.DefinitionId;
                                         // Site workflows use a different RestrictToType from List
                                         // and Reusable workflows. Site and List workflows share
                                         // the same Strings.brm() value, and Reusable workflows get
