@@ -676,12 +676,12 @@ namespace ListUpdaterEngine
                         message = string.Empty;
                         try
                         {
-                            // The previous list is handed to zXsbXZ together with gs and fw before
+                            // The previous list is handed to UpdateListFieldDefinitions together with gs and fw before
                             // it is disposed, so it is still usable during that call and only
                             // released after it.
                             if (gr != null)
                             {
-                                zXsbXZ(gs, fw);
+                                UpdateListFieldDefinitions(gs, fw);
                                 gr.Dispose();
                                 gr = null;
                             }

@@ -447,12 +447,12 @@ namespace ListUpdaterEngine
                             siteError = string.Empty;
                             try
                             {
-                                // The earlier site object is finished with zXsbXZ and disposed
+                                // The earlier site object is finished with UpdateListFieldDefinitions and disposed
                                 // before the next one opens, so only one site object is held at a
                                 // time.
                                 if (gp != null)
                                 {
-                                    zXsbXZ(gq,cq);                                                 
+                                    UpdateListFieldDefinitions(gq,cq);                                                 
                                     gp.Dispose();
                                     gp = null;
                                 }

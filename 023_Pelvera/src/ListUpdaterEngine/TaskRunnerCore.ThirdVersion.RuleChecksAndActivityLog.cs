@@ -865,7 +865,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Updates the field definitions of the list with the collected values through the list web service
         /// </summary>
-        private void zXsbXZ(eVnf1Z e, ICredentials cred)
+        private void UpdateListFieldDefinitions(eVnf1Z e, ICredentials cred)
         {
             Pelvera.DocKIT.AllList.Updating.ListManagement.Lists listWebService = null;
             XmlDocument xDoc = null;
