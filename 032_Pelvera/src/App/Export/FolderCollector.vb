@@ -272,7 +272,7 @@ Namespace App.Export
                     ' empty Files list leaves the field list empty.
                     fieldBuilder.Append(i.ResourceText.cuk() & fieldName & i.ResourceText.dvd())
                 Next
-                queryValue.syDKSZ = fieldBuilder.ToString
+                queryValue.ViewFields = fieldBuilder.ToString
                 queryValue.fcg = False
             End Sub
 
@@ -423,7 +423,7 @@ Namespace App.Export
                 For Each fieldName As String In ownerCollector.requestSettings.Files
                     fieldBuilder.Append(i.ResourceText.cuk() & fieldName & i.ResourceText.dvd())
                 Next
-                queryValue.syDKSZ = fieldBuilder.ToString
+                queryValue.ViewFields = fieldBuilder.ToString
                 queryValue.fcg = False
             End Sub
 

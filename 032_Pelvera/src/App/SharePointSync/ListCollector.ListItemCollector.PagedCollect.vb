@@ -82,13 +82,13 @@ Namespace App.SharePointSync
 
                             ' Explicit view fields from the request take precedence. A non-Nothing
                             ' element skips the view service lookup below.
-                            If Not String.IsNullOrWhiteSpace(request.ViewQuery.syDKSZ) Then
+                            If Not String.IsNullOrWhiteSpace(request.ViewQuery.ViewFields) Then
                                 ' This late-bound call is resolved by member name at run time, and
                                 ' its result must be an XmlNode.
                                 _clonedViewNode = CallByName(_bindingTarget, SharePointDefinition.ResourceStrings.ihv(), CallType.Get, XmlNodeType.Element, SharePointDefinition.ResourceStrings.got(), "")
-                                _clonedViewNode.InnerXml = request.ViewQuery.syDKSZ
+                                _clonedViewNode.InnerXml = request.ViewQuery.ViewFields
                                 _batchElement2 = _queryDocument.CreateElement(SharePointDefinition.ResourceStrings.got())
-                                _batchElement2.InnerXml = request.ViewQuery.syDKSZ
+                                _batchElement2.InnerXml = request.ViewQuery.ViewFields
                             End If
 
                             ' The pieces appended here form one string, which is placed after the

@@ -92,7 +92,7 @@ Partial Public Class ListCollector
                         Else
                             _queryElement.InnerXml = listener.ViewQuery.TT5nA
                         End If
-                        If Not String.IsNullOrWhiteSpace(listener.ViewQuery.syDKSZ) Then
+                        If Not String.IsNullOrWhiteSpace(listener.ViewQuery.ViewFields) Then
                             ' This is a late-bound get whose result is cast to XmlNode, so
                             ' _bindingTarget must return one.
                             _clonedViewNode = CType(CallByName(_bindingTarget, ResourceStrings.LogMessages.ihv,
@@ -101,9 +101,9 @@ Partial Public Class ListCollector
                                                     ResourceStrings.LogMessages.got, ""), XmlNode)
                             ' _clonedViewNode keeps the full field set, because RequestNextBatch
                             ' overwrites _batchElement2 with one batch at a time.
-                            _clonedViewNode.InnerXml = listener.ViewQuery.syDKSZ
+                            _clonedViewNode.InnerXml = listener.ViewQuery.ViewFields
                             _batchElement2 = _queryDocument.CreateElement(ResourceStrings.LogMessages.got)
-                            _batchElement2.InnerXml = listener.ViewQuery.syDKSZ
+                            _batchElement2.InnerXml = listener.ViewQuery.ViewFields
                         End If
                         If listener.ViewQuery.jkg Then
                             _closingTag &= ResourceStrings.LogMessages.ihw
