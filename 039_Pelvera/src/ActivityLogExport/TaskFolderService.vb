@@ -29,10 +29,10 @@ Public Class TaskFolderService
             ldefaultLookupTemplate = Strings2.hxd()
             profileStorePath = AccountSettingsStore.MZdp3() & Strings2.dqh() & sourceTaskName
             taskFilePath = AccountSettingsStore.MZdp3() & Strings2.dqh() & destinationTaskName
-            ' Settings are loaded under the source name. They are saved only after PF2p2Z has been
+            ' Settings are loaded under the source name. They are saved only after SetTaskName has been
             ' given the destination name.
             ltaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(sourceTaskName, ldefaultLookupTemplate)
-            ltaskSettings.PF2p2Z(destinationTaskName)
+            ltaskSettings.SetTaskName(destinationTaskName)
             ltaskSettings.__n5adfe51adffd5a27f516bbcb(sourceTaskName)
             ltaskSettings.ScheduleSettings.UserName = userName
             ltaskSettings.ScheduleSettings.Password = password

@@ -73,7 +73,7 @@ Public Module TaskBaseHashedNames
 
     ''' <summary>Names the task (PF7lmZ reads the name back).</summary>
     <Extension()>
-    Public Sub PF2p2Z(ByVal task As TaskBase, ByVal taskName As String)
+    Public Sub SetTaskName(ByVal task As TaskBase, ByVal taskName As String)
         task.TaskName = taskName
     End Sub
 

@@ -1,6 +1,6 @@
 ' Helpers that 039's ActivityLogExport.RuleEditorForm calls by names no file holds: the value quoting of its condition
 ' text, which is 017's StringFormat.Quotes (the same hashed name stands for it in 010's ListValueSplitter.CsvFormatter),
-' and the name of the task whose rules it edits (PF7lmZ; TaskFolderService sets that name through PF2p2Z).
+' and the name of the task whose rules it edits (PF7lmZ; TaskFolderService sets that name through SetTaskName).
 Imports System.Runtime.CompilerServices
 
 Namespace RemotingHelpers

@@ -205,7 +205,7 @@ Namespace ExportWizard
 
         Public Sub StoreSettings()
             ' Set before SaveSchedule, which copies PF7lmZ() into ScheduleTaskName.
-            currentTask.PF2p2Z(Me.TaskNameTextBox.Text.Trim)
+            currentTask.SetTaskName(Me.TaskNameTextBox.Text.Trim)
             If currentTask.__n092b58ae8835945738faf618().Contains(Strings2.eia()) Or _
                 currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ªΕ()) Then
                 currentTask.Metadata.DoesContinueWithWarnings = False
@@ -221,7 +221,7 @@ Namespace ExportWizard
 
                 Me.IsDirty = False
             End If
-            Me.currentTask.PF2p2Z(Me.TaskNameTextBox.Text.Trim)
+            Me.currentTask.SetTaskName(Me.TaskNameTextBox.Text.Trim)
         End Sub
 
 
