@@ -59,7 +59,7 @@ namespace ExportTasks
             qy = libraryItem;
             _DestinationFolder = localLibraryPath;
             _SubTask = subTask;
-            qz = libraryItem.O8OGwZ();
+            qz = libraryItem.GetHooks();
         }
         #endregion
 
@@ -83,14 +83,14 @@ namespace ExportTasks
 
                 // Builds the address the HTTP route requests from the library path and the
                 // server-relative path.
-                _FilePath = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(new Uri(libraryPath), serverRelativePath);
+                _FilePath = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(libraryPath), serverRelativePath);
                 _FileSize = await qx.__naca6d4e37debfe7d592652fd();
 
                 _HyperActionRow.ByteCount = _FileSize;
                 _TotalFileSize = _HyperActionRow.ByteCount;
                 // The size reported by the server is added to the shared totals before any
                 // download, so several downloaders running at once update them atomically.
-                Interlocked.Add(ref _SubTask.Session.HvrGvZ.TotalByteCount, _TotalFileSize);
+                Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _TotalFileSize);
                 Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _TotalFileSize);
 
                 bool fileExists = false;
@@ -378,7 +378,7 @@ namespace ExportTasks
                 // or lower.
                 if ((int)qz.__nb51a80b70327edd44be69cbd() <= 2)
                 {
-                    Interlocked.Add(ref _SubTask.Session.HvrGvZ.TotalByteCount, _FileSize);
+                    Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _FileSize);
                     Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);

@@ -54,7 +54,7 @@ namespace ExportTasks
                     fileStatistics.ByteCount = zp.__naca6d4e37debfe7d592652fd();
                     Interlocked.Add(ref task.ExportSettings.ItemDataRecord.TotalSize, fileStatistics.ByteCount);
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
-                    Interlocked.Add(ref task.Session.HvrGvZ.TotalByteCount, fileStatistics.ByteCount);
+                    Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = zp.x4GjlZ();
                     string webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                     string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
@@ -68,7 +68,7 @@ namespace ExportTasks
                         DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { StringTable.ReadText278() });
                         return;
                     }
-                    itemUrl = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(new Uri(webUrl), itemPath);
+                    itemUrl = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(webUrl), itemPath);
                     // If itemUrl has no '/', LastIndexOf returns -1 and Substring throws. The
                     // outer catch handles that and the version is not recorded.
                     fileStatistics.Path = itemUrl?.Substring(0, itemUrl.LastIndexOf('/')) ?? string.Empty;
@@ -444,7 +444,7 @@ namespace ExportTasks
                                 // ResponseHeadersRead lets the body stream to disk without being
                                 // buffered in memory. A null or unsuccessful response falls back
                                 // to RPC.
-                                using (HttpResponseMessage httpResponseMessage = await zo.O8OGwZ().mJyn2(zp.x4GjlZ(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().mJyn2(zp.x4GjlZ(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                                 {
                                     if (httpResponseMessage == null)
                                     {
@@ -554,7 +554,7 @@ namespace ExportTasks
                 itemPath = await zo.__n3a21fcf66279c01ec0056d00();
                 string version = zp.xWEF7();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
-                written = zo.O8OGwZ().__n9afca96bf8fef3caf44db30a(webUrl, relativeUrl, true, version, stream);
+                written = zo.GetHooks().__n9afca96bf8fef3caf44db30a(webUrl, relativeUrl, true, version, stream);
             }
             catch (Exception ex)
             {

@@ -54,7 +54,7 @@ namespace ExportTasks
                 this.ResultInfo.ResultNumber = 1;
                 this.Destination = this.SourceKey;
                 string folderId = await this.tf.__n3a21fcf66279c01ec0056d00();
-                this.FileKey = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(folderId);
+                this.FileKey = Converters.__n80dd726806ceb6238feabd1c.BuildKey(folderId);
                 // An empty key is recorded as a failure and counted in HFGYp, but initialisation
                 // continues and the remaining fields are still filled.
                 if(string.IsNullOrEmpty(this.FileKey))
@@ -66,7 +66,7 @@ namespace ExportTasks
                 
                 System.Uri siteUri = new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863());
                 string folderUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
-                this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(siteUri, folderUrl);
+                this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.BuildKey(siteUri, folderUrl);
                 this.Author = ExportApi.ExportFile.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
                 System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.ItemCount);
                 System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ItemTotal);
@@ -485,7 +485,7 @@ namespace ExportTasks
 
                 // The expected-download counter is raised by the whole batch up front, before any
                 // download starts.
-                System.Threading.Interlocked.Add(ref this.ti.HvrGvZ.QueuedTally, attachments.Count);
+                System.Threading.Interlocked.Add(ref this.ti.ExpectedStatistics.QueuedTally, attachments.Count);
                 
                 // Downloads run one after another. An exception in any one ends the loop, so the
                 // remaining attachments are not downloaded, and the item is marked failed.

@@ -752,7 +752,7 @@ namespace ListUpdaterEngine
                 // counted 1000 times; any other error number leaves it resumable.
                 if (this.jd == ResultNumber)
                 {
-                    if (this.L5xk8Z >= 1000)
+                    if (this.sameErrorCount >= 1000)
                     {
                         // no longer resumable as a job can throw error only upto 1000 time
                         return false;
@@ -779,19 +779,19 @@ namespace ListUpdaterEngine
                 {
                     if (this.jd == ResultNumber && this.gn.Metadata.CountAsError)
                     {
-                        L5xk8Z++;
+                        sameErrorCount++;
                     }
                     else
                     {
                         // The first occurrence of a counted error sets the counter to 0, so the
                         // 1000 limit in bba is reached on the 1001st consecutive occurrence.
-                        L5xk8Z = 0;
+                        sameErrorCount = 0;
                         this.jd = ResultNumber;
                     }
                 }
                 else
                 {
-                    L5xk8Z = 0;
+                    sameErrorCount = 0;
                     this.jd = ResultNumber;
                 }
             }
@@ -999,7 +999,7 @@ namespace ListUpdaterEngine
                     // Progress is the current batch index ke times percentPerStep plus the share of currentStepPercent
                     // over kf. kf of 0 gives infinity or NaN, and the (int) cast below then gives
                     // an undefined value.
-                    this.Wu0LBZ = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this.kf);
+                    this.progressPercentage = (Convert.ToDouble(this.percentPerStep) * this.ke) + ((double)this.currentStepPercent / (double)this.kf);
                 }
 
                 string nextPercentage = this.kf.ToString();
@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
                 string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
 
-                this._eventSource.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.Wu0LBZ, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
+                this._eventSource.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.progressPercentage, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
             }
             catch (Exception e)
             {

@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
             gw = "";
             gx = "";
             gy = "";
-            aAgrYZ = "";
+            actionColumnName = "";
             rowAction = "";
             attachmentColumn = "";
             G9UG9 = "";
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
             approvalStatusError = "";
             RHTEP = "";
             ir = "";
-            C43qHZ = "";
+            _createdByErrorDescription = "";
             _modifiedByErrorDescription = "";
             iu = DocKITListManagement12.SPContentApprovalStatusType.Pending;
             iv = "";
@@ -399,7 +399,7 @@ namespace ListUpdaterEngine
                         try
                         {
                             gw = gn.Metadata.ReferenceColumn;
-                            aAgrYZ = gn.Metadata.ActionColumn;
+                            actionColumnName = gn.Metadata.ActionColumn;
                             attachmentColumn = gn.Metadata.AttachmentColumn;
                             // The Љ and Ј columns are optional. When a column is absent, its field
                             // keeps the empty value it was reset to above.
@@ -430,9 +430,9 @@ namespace ListUpdaterEngine
                             // rowAction and G9UG9 are not reset for each row. When the column is
                             // missing or the option is off, the value from the previous row
                             // carries over.
-                            if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(aAgrYZ) != -1)
+                            if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(actionColumnName) != -1)
                             {
-                                rowAction = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
+                                rowAction = (DBNull.Value.Equals(dr[actionColumnName]) ? "" : dr[actionColumnName].ToString());
                             }
                             if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
                             {
@@ -676,12 +676,12 @@ namespace ListUpdaterEngine
                         message = string.Empty;
                         try
                         {
-                            // The previous list is handed to zXsbXZ together with gs and fw before
+                            // The previous list is handed to UpdateListFieldDefinitions together with gs and fw before
                             // it is disposed, so it is still usable during that call and only
                             // released after it.
                             if (gr != null)
                             {
-                                zXsbXZ(gs, fw);
+                                UpdateListFieldDefinitions(gs, fw);
                                 gr.Dispose();
                                 gr = null;
                             }

@@ -110,7 +110,7 @@ namespace ListUpdaterEngine
                                 try
                                 {
                                     gu = gl.Metadata.ReferenceColumn;
-                                    aAgrYZ = gl.Metadata.ActionColumn;
+                                    actionColumnName = gl.Metadata.ActionColumn;
                                     attachmentColumn = gl.Metadata.AttachmentColumn;
 
                                     // Path and FileLoc are optional columns. A missing column or
@@ -147,9 +147,9 @@ namespace ListUpdaterEngine
                                     // is reset for each row here.
                                     if (gl.Metadata.MixedActionOption)
                                     {
-                                        if (row.Table.Columns.IndexOf(aAgrYZ) != -1)
+                                        if (row.Table.Columns.IndexOf(actionColumnName) != -1)
                                         {
-                                            rowAction = (DBNull.Value.Equals(row[aAgrYZ])) ? "" : row[aAgrYZ].ToString();                                        
+                                            rowAction = (DBNull.Value.Equals(row[actionColumnName])) ? "" : row[actionColumnName].ToString();                                        
                                         }
                                     }
                                     
@@ -447,12 +447,12 @@ namespace ListUpdaterEngine
                             siteError = string.Empty;
                             try
                             {
-                                // The earlier site object is finished with zXsbXZ and disposed
+                                // The earlier site object is finished with UpdateListFieldDefinitions and disposed
                                 // before the next one opens, so only one site object is held at a
                                 // time.
                                 if (gp != null)
                                 {
-                                    zXsbXZ(gq,cq);                                                 
+                                    UpdateListFieldDefinitions(gq,cq);                                                 
                                     gp.Dispose();
                                     gp = null;
                                 }

@@ -462,10 +462,10 @@ namespace ListUpdaterEngine
             {
                 if (gr == ResultNumber)
                 {
-                    // L5xk8Z is 0 at the first occurrence of an error and goes up by one on each
+                    // sameErrorCount is 0 at the first occurrence of an error and goes up by one on each
                     // repeat. So this turns false on the 1001st consecutive occurrence of the same
                     // error.
-                    if (L5xk8Z >= 1000)
+                    if (sameErrorCount >= 1000)
                     {
                         return false;
                     }
@@ -496,17 +496,17 @@ namespace ListUpdaterEngine
                 {
                     if (gr == ResultNumber && fl.Metadata.CountAsError)
                     {
-                        L5xk8Z++;
+                        sameErrorCount++;
                     }
                     else
                     {
-                        L5xk8Z = 0;
+                        sameErrorCount = 0;
                         gr = ResultNumber;
                     }
                 }
                 else
                 {
-                    L5xk8Z = 0;
+                    sameErrorCount = 0;
                     gr = ResultNumber;
                 }
 
@@ -739,10 +739,10 @@ namespace ListUpdaterEngine
                     // Overall progress equals the completed share plus this step's percentage
                     // divided by hq. For example, with percentPerStep 2, hp 25, currentStepPercent 50 and hq 4, the
                     // result is 62.5, which is reported as 62.
-                    Wu0LBZ = percentPerStep * hp + (currentStepPercent / (double)hq);
+                    progressPercentage = percentPerStep * hp + (currentStepPercent / (double)hq);
                 }
                 activity = XPmaEZ;
-                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, currentStepPercent, (int)Wu0LBZ);
+                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, currentStepPercent, (int)progressPercentage);
             }
             catch (Exception ex)
             {
@@ -865,7 +865,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Updates the field definitions of the list with the collected values through the list web service
         /// </summary>
-        private void zXsbXZ(eVnf1Z e, ICredentials cred)
+        private void UpdateListFieldDefinitions(eVnf1Z e, ICredentials cred)
         {
             Pelvera.DocKIT.AllList.Updating.ListManagement.Lists listWebService = null;
             XmlDocument xDoc = null;
@@ -1116,7 +1116,7 @@ namespace ListUpdaterEngine
                     {
                         // External content types are added on every call, including when the pair
                         // already existed.
-                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in fp.zDm7vZ)
+                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in fp.ContentTypeSources)
                         {
                             gv.AddExternalContentTypeRow(exLibRow, cts.Key, (int)cts.Value);
                         }

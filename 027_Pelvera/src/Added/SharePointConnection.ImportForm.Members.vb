@@ -70,7 +70,7 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>Whether the list is hidden.</summary>
-        Public Function oTY9vZ() As Boolean
+        Public Function IsHidden() As Boolean
             Return _list.Hidden
         End Function
 
@@ -132,11 +132,11 @@ Namespace __n4048d5bc801d08858d6bc65e
         Inherits Pelvera.SharePoint.Remoting.UI.SPTreeView
 
         ''' <summary>The connection of the destination web (its request manager).</summary>
-        Public Sub MqhWXZ(ByVal connection As Pelvera.Dockit.WebRequestManager)
+        Public Sub SetConnection(ByVal connection As Pelvera.Dockit.WebRequestManager)
             RequestManager = If(connection Is Nothing, Nothing, connection.Connection)
         End Sub
 
-        Public Sub GC2DiZ(ByVal siteUrl As String)
+        Public Sub SetRootUrl(ByVal siteUrl As String)
             RootUrl = siteUrl
         End Sub
 

@@ -963,9 +963,9 @@ Public Class ImportForm
     Private Sub LoadDestinationTreeView()
 
         Try
-            DestinationTreeView.MqhWXZ(_web.RequestManager)
+            DestinationTreeView.SetConnection(_web.RequestManager)
             ' TrimEnd removes every trailing slash, so ".../site//" becomes ".../site".
-            DestinationTreeView.GC2DiZ(_taskSettings.GetSite().__n9ebc962ef89a3d498e5b5697().Trim().TrimEnd("/"c))
+            DestinationTreeView.SetRootUrl(_taskSettings.GetSite().__n9ebc962ef89a3d498e5b5697().Trim().TrimEnd("/"c))
             DestinationTreeView.JCBgP()
             DestinationTreeView.Select()
             Expand_Top_Node(DestinationTreeView)
@@ -1011,7 +1011,7 @@ Public Class ImportForm
             For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.GetLists()
                 Try
                     If list.__n44743630dc4ac83e8f128480() = 1 Then
-                        If Not list.oTY9vZ() Then
+                        If Not list.IsHidden() Then
                             child = New TreeNode(list.RpBinZ())
                             child.ImageKey = UiText.dgm()
                             child.SelectedImageKey = UiText.dgm()

@@ -84,7 +84,7 @@ namespace App.IO
 		private static SafeFileHandle OpenHandle(string path, FileMode mode, FileAccess access, FileShare share, FileOptions options)
 		{
 			g.NativeMethods.FileAccess fileAccess = LongPathNative.ToNativeAccess(access);
-			SafeFileHandle safeFileHandle = g.ac.YDxSdZ(path, fileAccess, (uint)share, IntPtr.Zero, (uint)mode, (uint)options, IntPtr.Zero);
+			SafeFileHandle safeFileHandle = g.ac.CreateFile(path, fileAccess, (uint)share, IntPtr.Zero, (uint)mode, (uint)options, IntPtr.Zero);
 			if (safeFileHandle.IsInvalid)
 			{
 				throw LongPathNative.CreateLastException();
@@ -292,7 +292,7 @@ namespace App.IO
 		{
 			// A value of -1 is the native failure marker, and the reason is read from the last
 			// Win32 error.
-			attributes = g.NativeMethods.C5RvbZ(path);
+			attributes = g.NativeMethods.GetFileAttributes(path);
 			if (attributes == (FileAttributes)(-1))
 			{
 				return Marshal.GetLastWin32Error();

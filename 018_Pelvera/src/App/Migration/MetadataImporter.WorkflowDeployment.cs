@@ -28,7 +28,7 @@ namespace App.Migration
                     Web web = clientContext.Web;
                     foreach (WorkflowInfo workflow in workflows)
                     {
-                        Guid definitionId = workflow.xwR2HZ;
+                        Guid definitionId = workflow.DefinitionId;
                         // A new subscription object is made for each workflow, so values set for
                         // an earlier workflow never reach a later one.
                         workflowSubscription = new WorkflowSubscription(clientContext);
@@ -112,7 +112,7 @@ namespace App.Migration
                                                 // The reference is looked up in ItemLookup first,
                                                 // and QIpLJ is asked only when that lookup returns
                                                 // null.
-                                                DocumentSetRef firstSource = ConnectionSettings.yqPy0Z(firstId.ToString());
+                                                DocumentSetRef firstSource = ConnectionSettings.GetListById(firstId.ToString());
                                                 firstRef = ItemLookup.__n998eff0a2a508766b4abd925(firstSource.BYp5WZ());
                                                 if (firstRef != null)
                                                 {
@@ -152,7 +152,7 @@ namespace App.Migration
                                             // two references failed.
                                             if (secondId != Guid.Empty)
                                             {
-                                                DocumentSetRef secondSource = ConnectionSettings.yqPy0Z(secondId.ToString());
+                                                DocumentSetRef secondSource = ConnectionSettings.GetListById(secondId.ToString());
                                                 secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                 if (secondRef != null)
                                                 {
@@ -177,7 +177,7 @@ namespace App.Migration
                                                     }
                                                 }
                                             }
-                                            workflowSubscription.DefinitionId = workflow.xwR2HZ;
+                                            workflowSubscription.DefinitionId = workflow.DefinitionId;
                                             workflowSubscription.Name = workflow.ZB6zO;
                                             workflowSubscription.Enabled = workflow.QResx;
                                             workflowSubscription.EventTypes = workflow.D388Z;
@@ -252,7 +252,7 @@ namespace App.Migration
                                                 }
                                                 if (firstId != Guid.Empty)
                                                 {
-                                                    DocumentSetRef firstSource = ConnectionSettings.yqPy0Z(firstId.ToString());
+                                                    DocumentSetRef firstSource = ConnectionSettings.GetListById(firstId.ToString());
                                                     firstRef = ItemLookup.__n998eff0a2a508766b4abd925(firstSource.BYp5WZ());
                                                     if (firstRef != null)
                                                     {
@@ -279,7 +279,7 @@ namespace App.Migration
                                                 }
                                                 if (secondId != Guid.Empty)
                                                 {
-                                                    DocumentSetRef secondSource = ConnectionSettings.yqPy0Z(secondId.ToString());
+                                                    DocumentSetRef secondSource = ConnectionSettings.GetListById(secondId.ToString());
                                                     secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                     if (secondRef != null)
                                                     {
@@ -319,7 +319,7 @@ namespace App.Migration
                                             }
                                             try
                                             {
-                                                workflowSubscription.DefinitionId = workflow.xwR2HZ;
+                                                workflowSubscription.DefinitionId = workflow.DefinitionId;
                                                 workflowSubscription.Name = workflow.ZB6zO;
                                                 workflowSubscription.Enabled = workflow.QResx;
                                                 workflowSubscription.EventTypes = workflow.D388Z;
@@ -406,7 +406,7 @@ namespace App.Migration
                     using (ClientContext clientContext = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().__n35486bd99d56c30be7b46863()))
                     {
                         Web web = clientContext.Web;
-                        Guid definitionId = workflow.xwR2HZ;
+                        Guid definitionId = workflow.DefinitionId;
                         // The key is the definition id as a string with Strings.bsc() removed. It
                         // is used only to track which definitions have already been handled.
                         string key = definitionId.ToString().Replace(Strings.bsc(), string.Empty);
@@ -445,7 +445,7 @@ namespace App.Migration
                                         WorkflowDefinition workflowDefinition = new WorkflowDefinition(clientContext);
                                         workflowDefinition.Description = workflow.dyi;
                                         workflowDefinition.DisplayName = workflow.dyh;
-                                        workflowDefinition.Id = workflow.xwR2HZ;
+                                        workflowDefinition.Id = workflow.DefinitionId;
                                         // Site workflows use a different RestrictToType from List
                                         // and Reusable workflows. Site and List workflows share
                                         // the same Strings.brm() value, and Reusable workflows get

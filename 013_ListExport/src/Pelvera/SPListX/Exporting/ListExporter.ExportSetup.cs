@@ -107,11 +107,11 @@ namespace Pelvera.SPListX.Exporting
                     {
                         listUrl = listUrl.Substring(0, listUrl.LastIndexOf(bg.җ()));
                     }
-                    // Takes the last path segment of the list URL as the folder name, after uUa1CZ
+                    // Takes the last path segment of the list URL as the folder name, after CleanFolderName
                     // has cleaned it. If the name is empty, no list folder is added, even when
                     // createListFolder is set.
                     folderName = listUrl.Substring(listUrl.LastIndexOf(bg.җ()) + 1);
-                    folderName = uUa1CZ(folderName);
+                    folderName = CleanFolderName(folderName);
                     folderPath = exportPath;
                     if (createListFolder && (folderName.Length > 0)) folderPath = System.IO.Path.Combine(folderPath, folderName);
                     this.kr = bg.aov();
@@ -272,12 +272,12 @@ namespace Pelvera.SPListX.Exporting
                             }
                         }
                     }
-                    // Q5GFkZ keeps a list for each folder path, with the created date at index 0
+                    // folderTimestamps keeps a list for each folder path, with the created date at index 0
                     // and the modified date at index 1. It is emptied after use so that the dates
                     // are not applied again for the next list.
-                    if (!this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && Q5GFkZ != null && Q5GFkZ.Count() > 0)
+                    if (!this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && folderTimestamps != null && folderTimestamps.Count() > 0)
                     {
-                        foreach (KeyValuePair<string, List<System.DateTime>> entry in Q5GFkZ)
+                        foreach (KeyValuePair<string, List<System.DateTime>> entry in folderTimestamps)
                         {
 
                             if (this.hw.FileOptions.RetainCreatedDate)
@@ -289,7 +289,7 @@ namespace Pelvera.SPListX.Exporting
                                 a.l.dw(entry.Key, entry.Value[1]);
                             }
                         }
-                        Q5GFkZ = new Dictionary<string, List<System.DateTime>>();
+                        folderTimestamps = new Dictionary<string, List<System.DateTime>>();
                     }
                 }
                 catch (System.Exception ex)

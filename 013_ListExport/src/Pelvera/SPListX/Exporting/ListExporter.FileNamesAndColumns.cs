@@ -738,7 +738,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					if (item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						h0iKuZ = MetadataFileWriter.AddColumn(be.azy(), be.adm(), false);
+						itemUrlColumn = MetadataFileWriter.AddColumn(be.azy(), be.adm(), false);
 						hm = MetadataFileWriter.AddColumn(be.aab(), be.adm(), false);
 					}
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() != 1)
@@ -1072,13 +1072,13 @@ namespace Pelvera.SPListX.Exporting
 				}
 				else
 				{
-					format = wpJVOZ(columnData.fPbqP.ToString());
+					format = GetDefaultFormat(columnData.fPbqP.ToString());
 				}
 
 				// Try using the default formats if no formats are matching the specified custom formats.
 				if (format == null || format.customFormat == null)
 				{
-					format = wpJVOZ(columnData.fPbqP.ToString());
+					format = GetDefaultFormat(columnData.fPbqP.ToString());
 				}
 
 				// Customized numeric or datetime value.

@@ -38,7 +38,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						ie = MetadataFileWriter.AddColumn(bg.afe(), bg.з(), true);
 					}
-					h0iKuZ = MetadataFileWriter.AddColumn(bg.brg(), bg.з(), false);
+					itemUrlColumn = MetadataFileWriter.AddColumn(bg.brg(), bg.з(), false);
 					ii = MetadataFileWriter.AddColumn(bg.awl(), bg.з(), false);
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() != 1)
 					{
@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
 						if (secondUser.Contains(bg.awd()))
 						{
 							string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(secondUser);
-							secondUser = currentList.GetWeb().ZGeodZ(loginName, UserNameQueryType.FullName);
+							secondUser = currentList.GetWeb().ResolveUserName(loginName, UserNameQueryType.FullName);
 						}
 					}
 					if (values.ContainsKey(bg.М()))
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
 						if (firstUser.Contains(bg.awd()))
 						{
 							string loginName2 = __n39ffb7a14bf91d51421f087a.C5vhlZ(firstUser);
-							firstUser = currentList.GetWeb().ZGeodZ(loginName2, UserNameQueryType.FullName);
+							firstUser = currentList.GetWeb().ResolveUserName(loginName2, UserNameQueryType.FullName);
 						}
 					}
 				}
@@ -409,7 +409,7 @@ namespace Pelvera.SPListX.Exporting
 									if (obj.ToString().Contains(bg.awd()))
 									{
 										string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(obj.ToString());
-										column.wu = currentList.GetWeb().ZGeodZ(loginName, UserNameQueryType.FullName);
+										column.wu = currentList.GetWeb().ResolveUserName(loginName, UserNameQueryType.FullName);
 									}
 								}
 								catch (Exception ex3)
@@ -475,11 +475,11 @@ namespace Pelvera.SPListX.Exporting
 				}
 				else
 				{
-					metadataFormats = wpJVOZ(column.fPbqP.ToString());
+					metadataFormats = GetDefaultFormat(column.fPbqP.ToString());
 				}
 				if (metadataFormats == null || metadataFormats.customFormat == null)
 				{
-					metadataFormats = wpJVOZ(column.fPbqP.ToString());
+					metadataFormats = GetDefaultFormat(column.fPbqP.ToString());
 				}
 				if (metadataFormats != null && metadataFormats.customFormat != null)
 				{
@@ -635,7 +635,7 @@ namespace Pelvera.SPListX.Exporting
 			// the column handles used below.
 			if (MetadataFileWriter == null)
 			{
-				qeT5FZ(context, guid, "");
+				WriteListMetadataFile(context, guid, "");
 			}
 			try
 			{
@@ -675,11 +675,11 @@ namespace Pelvera.SPListX.Exporting
 							MetadataFileWriter.SetValue(ie, filePath);
 						}
 						// Cuts fileUrl at its last bg.җ() separator, so the parent part goes to
-						// the h0iKuZ column while the full URL already went to ic. If the
+						// the itemUrlColumn column while the full URL already went to ic. If the
 						// separator is absent, LastIndexOf returns -1 and Remove throws, which the
 						// surrounding catch turns into a failed row.
 						fileUrl = fileUrl.Remove(fileUrl.LastIndexOf(bg.җ()));
-						MetadataFileWriter.SetValue(h0iKuZ, fileUrl);
+						MetadataFileWriter.SetValue(itemUrlColumn, fileUrl);
 						if (fieldValues.Contains(bg.auz()))
 						{
 							MetadataFileWriter.SetValue(ii, (fieldValues[bg.auz()] != null) ? fieldValues[bg.auz()].ToString() : "");

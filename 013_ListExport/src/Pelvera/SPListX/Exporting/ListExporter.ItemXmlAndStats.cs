@@ -16,7 +16,7 @@ namespace Pelvera.SPListX.Exporting
             // The writer is created lazily on first use for this item.
             if (MetadataFileWriter == null)
             {
-                qeT5FZ(provider, lItemId, "");
+                WriteListMetadataFile(provider, lItemId, "");
             }
             try
             {
@@ -65,7 +65,7 @@ namespace Pelvera.SPListX.Exporting
                 // so nothing more is written for that item.
                 itemURL = itemURL.Remove(itemURL.LastIndexOf(bg.җ()));
 
-                MetadataFileWriter.SetValue(h0iKuZ, itemURL);
+                MetadataFileWriter.SetValue(itemUrlColumn, itemURL);
                
                 // The value comes from the bg.auz() key when present; otherwise the bg.Г() key is
                 // used. A null value in either becomes an empty string.
@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         // When custom formats are configured, the node is looked up by key pair
-                        // through ni; otherwise wpJVOZ gives the default node. With no node, the
+                        // through ni; otherwise GetDefaultFormat gives the default node. With no node, the
                         // raw value is written unchanged.
                         if (customValues.Keys.Contains(bg.aax()))
                         {
@@ -127,7 +127,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                matchingNode = this.wpJVOZ(bg.alj());
+                                matchingNode = this.GetDefaultFormat(bg.alj());
                             }
 
                             if (matchingNode != null)
@@ -146,7 +146,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                matchingNode = this.wpJVOZ(bg.aoe());
+                                matchingNode = this.GetDefaultFormat(bg.aoe());
                             }
                             if (matchingNode != null)
                             {
@@ -196,7 +196,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    matchingNode = this.wpJVOZ(bg.aoe());
+                                    matchingNode = this.GetDefaultFormat(bg.aoe());
                                 }
                                 if (matchingNode != null)
                                 {
@@ -223,7 +223,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    matchingNode = this.wpJVOZ(bg.alj());
+                                    matchingNode = this.GetDefaultFormat(bg.alj());
                                 }
                                 if (matchingNode != null)
                                 {
