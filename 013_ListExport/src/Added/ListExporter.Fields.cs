@@ -621,13 +621,13 @@ namespace ListExport
 
         partial class FolderExportHandler
         {
-            private Guid NR0vx;
+            private Guid viewGuid;
             private __n9571a7e38acef1757c493517.ListNode ppyWz;
         }
 
         partial class FolderRequestPayload
         {
-            private Guid NR0vx;
+            private Guid viewGuid;
             private __n9571a7e38acef1757c493517.ListNode ppyWz;
         }
     }

@@ -846,7 +846,7 @@ namespace ListExport
             public FileItemExportHandler()
             {
                 QhSTl = string.Empty;
-                NR0vx = System.Guid.Empty;
+                viewGuid = System.Guid.Empty;
                 bIbmf = string.Empty;
                 xq = 0;
             }
@@ -1055,7 +1055,7 @@ namespace ListExport
                                     #endregion
                                     this._ItemID = itemResult.zlo9I();
                                     // process item data for export action
-                                    xp.ExportDocument(G5yZ2, itemResult.Vr9RTZ(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, NR0vx, QhSTl);
+                                    xp.ExportDocument(G5yZ2, itemResult.Vr9RTZ(), itemResult.zlo9I(), UserDefinedFolderPath, 1, exportItem, viewGuid, QhSTl);
                                 }
                                 else
                                 {

@@ -458,7 +458,7 @@ namespace ListExport
                 if (view != null)
                 {
                     this.yfvVX = view;
-                    this.NR0vx = view.__n75d6f53eed260574c386292f();
+                    this.viewGuid = view.__n75d6f53eed260574c386292f();
                 }
 
                 // The filter text is captured once, at prepare time, so later changes to clImz do
@@ -473,7 +473,7 @@ namespace ListExport
                 // fields.
                 if (this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >=2)
                 {
-                    if (this.NR0vx.Equals(Guid.Empty))
+                    if (this.viewGuid.Equals(Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                             query.iNo03Z(StringTable.ReadText045());
@@ -496,7 +496,7 @@ namespace ListExport
                 }
                 else
                 {
-                    if (this.NR0vx.Equals(Guid.Empty))
+                    if (this.viewGuid.Equals(Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
@@ -583,7 +583,7 @@ namespace ListExport
 
                         if (csomItem != null)
                         {
-                            this.pk.ExportItemToFolder(this.pj, itemResult.Vr9RTZ(), 1, csomItem, false, this.NR0vx);
+                            this.pk.ExportItemToFolder(this.pj, itemResult.Vr9RTZ(), 1, csomItem, false, this.viewGuid);
                         }
                         else
                             LogProvider.eWkNW().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
@@ -725,7 +725,7 @@ namespace ListExport
 
                 if (view != null)
                 {
-                    this.NR0vx = view.__n75d6f53eed260574c386292f();
+                    this.viewGuid = view.__n75d6f53eed260574c386292f();
                     this.yfvVX = view;
                 }
                 this.bIbmf = this.pq.clImz;
@@ -735,7 +735,7 @@ namespace ListExport
             {
                 if (this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
                 {
-                    if (this.NR0vx.Equals(Guid.Empty))
+                    if (this.viewGuid.Equals(Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                             query.iNo03Z(StringTable.ReadText045());
@@ -758,7 +758,7 @@ namespace ListExport
                 }
                 else
                 {
-                    if (this.NR0vx.Equals(Guid.Empty))
+                    if (this.viewGuid.Equals(Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {

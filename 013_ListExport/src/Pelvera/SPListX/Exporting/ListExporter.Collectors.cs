@@ -53,7 +53,7 @@ namespace Pelvera.SPListX.Exporting
                 mn = new __n0d77f28bb91e25be3b67b950();
                 if (viewInformation != null)
                 {
-                    NR0vx = viewInformation.__n75d6f53eed260574c386292f();                    
+                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();                    
                 }                
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
@@ -73,7 +73,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // An empty view Guid means no view is used, so only the user's query, or the
                     // prefix alone, goes in.
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {                        
                         if (String.IsNullOrEmpty(CAML))
                         {
@@ -106,7 +106,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
@@ -278,7 +278,7 @@ namespace Pelvera.SPListX.Exporting
 
             public Guid ViewGuid
             {
-                get { return NR0vx; }
+                get { return viewGuid; }
             }
 
             public __n0d77f28bb91e25be3b67b950 ViewQuery
@@ -434,7 +434,7 @@ namespace Pelvera.SPListX.Exporting
                 if (viewInformation != null)
                 {
                     // The view object is kept so OnCollect can pass it on to mBsTm.
-                    NR0vx = viewInformation.__n75d6f53eed260574c386292f();
+                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();
                     yfvVX = viewInformation;
                 }
 
@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
 
                 if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
                 {
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
@@ -477,7 +477,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
@@ -622,7 +622,7 @@ namespace Pelvera.SPListX.Exporting
 
             public Guid ViewGuid
             {
-                get { return NR0vx; }
+                get { return viewGuid; }
             }
 
             public __n0d77f28bb91e25be3b67b950 ViewQuery
@@ -899,7 +899,7 @@ namespace Pelvera.SPListX.Exporting
                 ni = new __n0d77f28bb91e25be3b67b950();
                 if (viewInformation != null)
                 {
-                    NR0vx = viewInformation.__n75d6f53eed260574c386292f();
+                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();
                     yfvVX = viewInformation;
                 }
 
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
 
                 if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
                 {
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {                        
                         if (String.IsNullOrEmpty(CAML))
                         {
@@ -942,7 +942,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
@@ -1084,7 +1084,7 @@ namespace Pelvera.SPListX.Exporting
 
             public Guid ViewGuid
             {
-                get { return NR0vx; }
+                get { return viewGuid; }
             }
 
             public __n0d77f28bb91e25be3b67b950 ViewQuery

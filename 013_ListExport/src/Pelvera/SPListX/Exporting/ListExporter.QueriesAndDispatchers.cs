@@ -202,11 +202,11 @@ namespace Pelvera.SPListX.Exporting
                 tw = destinationUrl;
                 _listGuid = sourceList.__n75d6f53eed260574c386292f();
 
-                // When view is null, yfvVX and NR0vx keep whatever they held before this call.
+                // When view is null, yfvVX and viewGuid keep whatever they held before this call.
                 if (view != null)
                 {
                     yfvVX = view;
-                    NR0vx = view.__n75d6f53eed260574c386292f();
+                    viewGuid = view.__n75d6f53eed260574c386292f();
                 }
 
                 // The custom filter is copied once here. A later change to the runner's value is
@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // An empty view id means "no view". The view's fields are then never applied
                     // to the query.
-                    if (NR0vx.Equals(System.Guid.Empty))
+                    if (viewGuid.Equals(System.Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(bIbmf))
                         {
@@ -284,7 +284,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    if (NR0vx.Equals(System.Guid.Empty))
+                    if (viewGuid.Equals(System.Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(bIbmf))
                         {
@@ -461,7 +461,7 @@ namespace Pelvera.SPListX.Exporting
                                 1,
                                 xmlNode,
                                 false,
-                                NR0vx
+                                viewGuid
                             );
                         }
                         else

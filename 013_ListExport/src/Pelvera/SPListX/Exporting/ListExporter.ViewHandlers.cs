@@ -28,7 +28,7 @@ namespace Pelvera.SPListX.Exporting
 			public ab()
 			{
 				QhSTl = string.Empty;
-				NR0vx = Guid.Empty;
+				viewGuid = Guid.Empty;
 				bIbmf = string.Empty;
 				te = 0;
 			}
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						if (listItem.__ncaf97de34d89f8a7e0b0c006())
 						{
-							td.oz(G5yZ2, itemResult.Vr9RTZ(), 1d, listItem, NR0vx, QhSTl);
+							td.oz(G5yZ2, itemResult.Vr9RTZ(), 1d, listItem, viewGuid, QhSTl);
 						}
 					}
 					catch (Exception caught)
@@ -233,7 +233,7 @@ namespace Pelvera.SPListX.Exporting
 				if ((int)ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
 				{
                     
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {
 						query.iNo03Z(bg.abh());
 						if (!string.IsNullOrEmpty(bIbmf)){
@@ -257,7 +257,7 @@ namespace Pelvera.SPListX.Exporting
                 //SPListManager without Caml
                 else
                 {
-                    if (NR0vx.Equals(Guid.Empty))
+                    if (viewGuid.Equals(Guid.Empty))
                     {
                         if (string.IsNullOrEmpty(bIbmf))
                         {
@@ -312,7 +312,7 @@ namespace Pelvera.SPListX.Exporting
 				if (view != null)
 				{
 					yfvVX = view;
-					NR0vx = view.__n75d6f53eed260574c386292f();
+					viewGuid = view.__n75d6f53eed260574c386292f();
 				}
 				bIbmf = td.clImz;
 			}
@@ -448,7 +448,7 @@ namespace Pelvera.SPListX.Exporting
 				currentList = tj.currentList;
 				if (view != null)
 				{
-					NR0vx = view.__n75d6f53eed260574c386292f();
+					viewGuid = view.__n75d6f53eed260574c386292f();
 					yfvVX = view;
 				}
 				bIbmf = tj.clImz;
@@ -458,7 +458,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				if ((int)ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
 				{
-					if (NR0vx.Equals(Guid.Empty))
+					if (viewGuid.Equals(Guid.Empty))
 					{
 						if (string.IsNullOrEmpty(bIbmf))
 						{
@@ -485,7 +485,7 @@ namespace Pelvera.SPListX.Exporting
 				else
 				{
 					//SPListManager without Caml
-					if (NR0vx.Equals(Guid.Empty))
+					if (viewGuid.Equals(Guid.Empty))
 					{
 						
 						if (string.IsNullOrEmpty(bIbmf))
