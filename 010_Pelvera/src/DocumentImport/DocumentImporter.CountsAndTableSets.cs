@@ -552,7 +552,7 @@ namespace DocumentImport
 			qPBhn = DateTime.Now;
 			db = DateTime.Now;
 			gIw0WZ = DateTime.Now;
-			l1yHZ = DateTime.MinValue;
+			createdDateUtc = DateTime.MinValue;
 			dc = DateTime.MinValue;
 			dd = DateTime.MinValue;
 			de = DateTime.MinValue;

@@ -732,7 +732,7 @@ namespace a
                         case Pelvera.XPlica.SystemDateUpdateOptions.ColumnValue:
                             Pelvera.SharePoint.Remoting.SPField createdField = null;
 
-                            // When no field is found under bo.aus(), l1yHZ copies YU5yFZ as it
+                            // When no field is found under bo.aus(), createdDateUtc copies YU5yFZ as it
                             // stands on entry. Nothing is read from the server.
                             if (jt.E8jkU.TryGetValue(bo.aus(), out createdField))
                             {
@@ -741,9 +741,9 @@ namespace a
 
                                     try
                                     {
-                                        // TryParse failure sets l1yHZ to MinValue without a
+                                        // TryParse failure sets createdDateUtc to MinValue without a
                                         // message.
-                                        System.DateTime.TryParse(RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out l1yHZ);
+                                        System.DateTime.TryParse(RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out createdDateUtc);
                                     }
                                     catch (System.Exception ex)
                                     {
@@ -755,7 +755,7 @@ namespace a
                             }
                             else
                             {
-                                l1yHZ = YU5yFZ;
+                                createdDateUtc = YU5yFZ;
                             }
 
                             break;

@@ -627,7 +627,7 @@ namespace ListUpdaterEngine
 
 							// MinValue means there is no UTC value, so the local date is sent and
 							// marked as Local.
-							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
+							if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
 								details.Created = YU5yFZ;
@@ -635,7 +635,7 @@ namespace ListUpdaterEngine
 							else
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Utc;
-								details.Created = l1yHZ;
+								details.Created = createdDateUtc;
 							}
 						}
 
@@ -723,7 +723,7 @@ namespace ListUpdaterEngine
 						{
 							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
 
-							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
+							if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
 								details.Created = YU5yFZ;
@@ -731,7 +731,7 @@ namespace ListUpdaterEngine
 							else
 							{
 								details.CreatedKind = DocKITListManagement12.DateTimeKind.Utc;
-								details.Created = l1yHZ;
+								details.Created = createdDateUtc;
 							}
 						}
 

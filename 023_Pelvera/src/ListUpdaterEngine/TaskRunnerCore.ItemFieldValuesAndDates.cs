@@ -360,10 +360,10 @@ namespace ListUpdaterEngine
 
                 if (string.IsNullOrEmpty(createdError))
                 {
-                    // This seeds l1yHZ from DateTime.MinValue, so only the Original cases below
+                    // This seeds createdDateUtc from DateTime.MinValue, so only the Original cases below
                     // replace it with a real date from the item. The check further down relies on
                     // that.
-                    l1yHZ = baseDate;
+                    createdDateUtc = baseDate;
 
                     Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions options = gn.Metadata.FileCreatedDateOptions;
                     switch (options)
@@ -436,14 +436,14 @@ namespace ListUpdaterEngine
                                 try
                                 {
                                     // Only the two Original options read the date from the item.
-                                    // If the read fails, l1yHZ goes back to MinValue, so the
+                                    // If the read fails, createdDateUtc goes back to MinValue, so the
                                     // computed-date branch is taken when writing.
-                                    l1yHZ = item.__n0fc594b1c5bd7c30c6eac959();
+                                    createdDateUtc = item.__n0fc594b1c5bd7c30c6eac959();
                                 }
                                 catch (Exception ex)
                                 {
                                     createdError = b.y.afk() + ex.Message + b.y.afl() + message + b.y.afm();
-                                    l1yHZ = DateTime.MinValue;
+                                    createdDateUtc = DateTime.MinValue;
                                 }
                                 break;
                             }
@@ -512,11 +512,11 @@ namespace ListUpdaterEngine
                     if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
-                        // Equality with DateTime.MinValue is what picks the branch. When l1yHZ
+                        // Equality with DateTime.MinValue is what picks the branch. When createdDateUtc
                         // still holds the value derived from baseDate, the computed YU5yFZ is
                         // written with Unspecified kind. When it holds the item's own value from
                         // the Original cases, that value is written as UTC.
-                        if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
+                        if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             // The kind on gr is switched only for this one write and put back to
                             // Utc right after. Later writes through gr therefore keep assuming
@@ -529,7 +529,7 @@ namespace ListUpdaterEngine
                         else
                         {
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, l1yHZ.ToString(b.y.afs()));
+                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDateUtc.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
                         }
                     }

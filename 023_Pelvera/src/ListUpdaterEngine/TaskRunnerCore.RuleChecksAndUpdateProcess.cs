@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
             rRgYy = string.Empty;
             umLokZ = true;
             YU5yFZ = DateTime.Now;
-            l1yHZ = DateTime.MinValue;
+            createdDateUtc = DateTime.MinValue;
             hp = DateTime.Now;
             hq = DateTime.MinValue;
             qPBhn = DateTime.Now;

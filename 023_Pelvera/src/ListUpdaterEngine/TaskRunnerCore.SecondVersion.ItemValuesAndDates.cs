@@ -352,10 +352,10 @@ namespace ListUpdaterEngine
                 createdError = CheckServiceStatusForSystemDate(true, true);
                 if (string.IsNullOrEmpty(createdError))
                 {
-                    // minDate is always MinValue here. Setting l1yHZ to it marks that no
+                    // minDate is always MinValue here. Setting createdDateUtc to it marks that no
                     // source-document date was read, and the write step further down depends on
                     // that.
-                    l1yHZ = minDate;
+                    createdDateUtc = minDate;
                     SystemDateUpdateOptions createdOption = gl.Metadata.FileCreatedDateOptions;
                     switch (createdOption)
                     {
@@ -436,9 +436,9 @@ namespace ListUpdaterEngine
                             createdSource = "";
                             try
                             {
-                                // Only l1yHZ is set from the source document. YU5yFZ keeps its
-                                // earlier value, and the non-MinValue branch below writes l1yHZ.
-                                l1yHZ = item.__n0fc594b1c5bd7c30c6eac959();
+                                // Only createdDateUtc is set from the source document. YU5yFZ keeps its
+                                // earlier value, and the non-MinValue branch below writes createdDateUtc.
+                                createdDateUtc = item.__n0fc594b1c5bd7c30c6eac959();
                             }
                             catch (Exception ex)
                             {
@@ -449,7 +449,7 @@ namespace ListUpdaterEngine
                                 parts[3] = createdSource;
                                 parts[4] = a.y.yt();
                                 createdError = string.Concat(parts);
-                                l1yHZ = DateTime.MinValue;
+                                createdDateUtc = DateTime.MinValue;
                             }
                             break;
                         default:
@@ -512,10 +512,10 @@ namespace ListUpdaterEngine
                     if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         createdField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
-                        // A MinValue l1yHZ means no source date was read. YU5yFZ is written with
+                        // A MinValue createdDateUtc means no source date was read. YU5yFZ is written with
                         // the Unspecified kind so it is not shifted, and the kind is then set back
                         // to Utc.
-                        if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
+                        if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
                             item.__n0dbb4f2970696647f5a04bd4(createdField, YU5yFZ.ToString(a.y.akq()));
@@ -524,7 +524,7 @@ namespace ListUpdaterEngine
                         else
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, l1yHZ.ToString(a.y.akq()));
+                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDateUtc.ToString(a.y.akq()));
                         }
                     }
                 }
@@ -684,7 +684,7 @@ namespace ListUpdaterEngine
                     if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         modifiedField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
-                        // Unlike l1yHZ, dm is never reset at the start of this method. A value
+                        // Unlike createdDateUtc, dm is never reset at the start of this method. A value
                         // from an earlier item can still hold, and it makes this branch write that
                         // stale date.
                         if (dm.CompareTo(DateTime.MinValue) == 0)

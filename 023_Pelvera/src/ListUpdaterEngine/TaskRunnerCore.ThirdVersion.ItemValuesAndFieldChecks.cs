@@ -505,13 +505,13 @@ namespace ListUpdaterEngine
                             try
                             {
                                 // For this option the created date is read from the source file
-                                // into l1yHZ, not into YU5yFZ.
-                                l1yHZ = sourceFile.__n0fc594b1c5bd7c30c6eac959();
+                                // into createdDateUtc, not into YU5yFZ.
+                                createdDateUtc = sourceFile.__n0fc594b1c5bd7c30c6eac959();
                             }
                             catch(Exception ex)
                             {
                                 createdDateError = u.akk() + ex.Message + u.akl() + createdDateSource + u.aaf();
-                                l1yHZ = DateTime.MinValue;
+                                createdDateUtc = DateTime.MinValue;
                             }
                             break;
                             

@@ -34,7 +34,7 @@ namespace App.Migration
                 {
                     // Both timestamps are reset so a web-part record built later never carries
                     // dates from the previous item.
-                    l1yHZ = System.DateTime.MinValue;
+                    createdDateUtc = System.DateTime.MinValue;
                     gt = System.DateTime.MinValue;
                     // The exact runtime type is compared, so a subclass of either type matches
                     // neither branch and leaves stream null.
@@ -509,7 +509,7 @@ namespace App.Migration
                                     record.dwt = defaultWebTitle;
                                     record.PLJQH = defaultListTitle;
                                     record.dwr = itemCreated;
-                                    record.dws = l1yHZ;
+                                    record.dws = createdDateUtc;
 
                                     record.rCFx3 = itemModified;
                                     record.o62uwZ = gt;
