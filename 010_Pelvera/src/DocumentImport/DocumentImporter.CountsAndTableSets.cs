@@ -642,7 +642,7 @@ namespace DocumentImport
 		{
 			// The counters are cleared before the summary and state rows are saved, so the first
 			// saved snapshot of a run starts at zero.
-			MUwWw = 0;
+			taskErrorCount = 0;
 
 			ResetCounters();
 			UpsertSummaryRow();
@@ -699,12 +699,12 @@ namespace DocumentImport
 				// the table keeps a single summary row.
 				if (eq == null)
 				{
-                    eq = ep.Rows.Add(gn, MUwWw, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb);
+                    eq = ep.Rows.Add(gn, taskErrorCount, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb);
 				}
 				else
 				{
 					// The value order must match the column order defined in CreateLogTables.
-					eq.ItemArray = new object[] { gn, MUwWw, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb };
+					eq.ItemArray = new object[] { gn, taskErrorCount, go, aYoSiZ, m5nbDZ, da4So, gp, TU2Eb };
 				}
 
 				ep.AcceptChanges();

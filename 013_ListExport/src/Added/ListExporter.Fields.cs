@@ -290,7 +290,7 @@ namespace ListExport
         private FieldSpec modifiedColumn;
         private DateTime modifiedDate;
         private string modifiedStatus;
-        private int MUwWw;
+        private int taskErrorCount;
         private string newVersionData;
         private List<string> noActiveDirectoryAccess;
         private int NoofSites_NoofitemsTotal;

@@ -1082,7 +1082,7 @@ namespace ListExport
                     {
                         blnComplete = false;
                         hv = JoinPath(hv, StringTable.ReadText222() + e.Message);
-                        MUwWw++;
+                        taskErrorCount++;
 
                         Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText223(), e.Message);
                     }
@@ -1090,7 +1090,7 @@ namespace ListExport
                     {
                         // The record, XML, summary and dataset files are written again only when
                         // closing MetadataFileWriter threw, so the error text appended to hv and the raised
-                        // MUwWw reach the saved files.
+                        // taskErrorCount reach the saved files.
                         if (blnComplete == false)
                         {
                             SaveListRecord(currentList);
@@ -1142,9 +1142,9 @@ namespace ListExport
                 Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText224(), e.Message);
             }
             // A Complete result is downgraded to Incomplete when any close error was counted in
-            // MUwWw, including the error counted just above in this method, so this check must
+            // taskErrorCount, including the error counted just above in this method, so this check must
             // stay after both close blocks.
-            if (fe == ExportResult.Complete && MUwWw > 0)
+            if (fe == ExportResult.Complete && taskErrorCount > 0)
                 fe = ExportResult.Incomplete;
         }
         #endregion

@@ -848,7 +848,7 @@ namespace ListUpdaterEngine
                     {
                         // this is a failed export - switch failed counter
                         HFGYp++;
-                        this.MUwWw++;
+                        this.taskErrorCount++;
                         // Persist error log when it have error messages
                         this.WriteError();
                         // increment error counter for resumption control
@@ -968,7 +968,7 @@ namespace ListUpdaterEngine
             this.jw = 0;
             overwrittenCount = 0;
 
-            this.MUwWw = 0;
+            this.taskErrorCount = 0;
             this.kb = 0;
             // exception and error counters
             this.kc = 0;

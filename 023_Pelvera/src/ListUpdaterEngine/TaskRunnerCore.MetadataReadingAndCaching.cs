@@ -71,7 +71,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.any(), ex.Message);
-                MUwWw++;
+                taskErrorCount++;
                 // The user message depends on whether the metadata file exists: a missing file
                 // gets a fixed message, otherwise the exception text is shown.
                 if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
@@ -147,7 +147,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anw(), ex.Message);
-                MUwWw++;
+                taskErrorCount++;
                 if (!System.IO.File.Exists(gn.Lookup.MetadataFile))
                 {
                     aYoSiZ = b.y.anx();
@@ -213,7 +213,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ant(), ex.Message);
-                MUwWw++;
+                taskErrorCount++;
             }
             return false;
         }

@@ -599,7 +599,7 @@ namespace ListUpdaterEngine
                     if ((bWxRE < 0) || (xmw2z != string.Empty))
                     {
                         HFGYp++;
-                        MUwWw++;
+                        taskErrorCount++;
 
                         YvqDpZ();
 

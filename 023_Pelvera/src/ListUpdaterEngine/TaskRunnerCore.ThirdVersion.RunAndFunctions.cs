@@ -83,7 +83,7 @@ namespace ListUpdaterEngine
                    u.ui(),
                    u.adb(),
                    ex.Message);
-                MUwWw++;
+                taskErrorCount++;
                 return false;
             }
 
@@ -116,7 +116,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                MUwWw++;
+                taskErrorCount++;
                 ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
                   u.ut(),
                   u.acz(),

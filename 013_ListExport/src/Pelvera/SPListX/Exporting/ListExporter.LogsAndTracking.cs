@@ -61,7 +61,7 @@ namespace Pelvera.SPListX.Exporting
                     if (bWxRE < 0 || xmw2z != string.Empty)
                     {
                         HFGYp++;
-                        MUwWw++;
+                        taskErrorCount++;
                         LogWebRequest();
                         TrackExportOptions();
                         sLX8l();
@@ -575,11 +575,11 @@ namespace Pelvera.SPListX.Exporting
                 // overwrite it in place.
                 if (kg == null)
                 {
-                    kg = kf.Rows.Add(MUwWw, ip, ir, ll, mg);
+                    kg = kf.Rows.Add(taskErrorCount, ip, ir, ll, mg);
                 }
                 else
                 {
-                    kg.ItemArray = new object[] { MUwWw, ip, ir, ll, mg };
+                    kg.ItemArray = new object[] { taskErrorCount, ip, ir, ll, mg };
                 }
                 kf.AcceptChanges();
 

@@ -259,12 +259,12 @@ namespace Pelvera.SPListX.Exporting
         {
         }
         /// <summary>
-        /// First preparation step of an export run. The per-item counter MUwWw is reset before the
+        /// First preparation step of an export run. The per-item counter taskErrorCount is reset before the
         /// first tracking row is written.
         /// </summary>
         internal override bool __n92d49c1e3ff8a0b7422cdc8d()
         {
-            MUwWw = 0;
+            taskErrorCount = 0;
 
             iw();
             ja();

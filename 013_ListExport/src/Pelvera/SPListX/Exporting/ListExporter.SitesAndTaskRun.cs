@@ -661,7 +661,7 @@ namespace Pelvera.SPListX.Exporting
                         isClosed = false;
                         iq = ou(iq, bg.bae() + ex.Message);
                         // Each close failure is counted, which later downgrades a Complete result.
-                        MUwWw++;
+                        taskErrorCount++;
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.baf(), ex.Message);
                     }
                     finally
@@ -708,8 +708,8 @@ namespace Pelvera.SPListX.Exporting
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bag(), ex.Message);
             }
             // A run that otherwise completed is downgraded to Incomplete when any error was
-            // counted in MUwWw, such as a failed close here or a failed batch file load.
-            if (mh == ExportResult.Complete && MUwWw > 0)
+            // counted in taskErrorCount, such as a failed close here or a failed batch file load.
+            if (mh == ExportResult.Complete && taskErrorCount > 0)
                 mh = ExportResult.Incomplete;
         }
         /// <summary>
@@ -904,7 +904,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                MUwWw++;
+                taskErrorCount++;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azy(), ex.Message);
                 // A missing file gets a fixed message. Otherwise the exception text itself is
                 // shown.

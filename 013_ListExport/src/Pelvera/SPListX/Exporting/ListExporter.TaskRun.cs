@@ -358,7 +358,7 @@ namespace Pelvera.SPListX.Exporting
                     catch (Exception ex)
                     {
                         gl = jr(gl, b.ar.ahf() + ex.Message);
-                        MUwWw++;
+                        taskErrorCount++;
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
                     }
                     finally
@@ -414,9 +414,9 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            // A run that reached Complete but logged errors (MUwWw above zero) is reported as
+            // A run that reached Complete but logged errors (taskErrorCount above zero) is reported as
             // Incomplete.
-            if (fl == ExportResult.Complete && MUwWw > 0) fl = ExportResult.Incomplete;
+            if (fl == ExportResult.Complete && taskErrorCount > 0) fl = ExportResult.Incomplete;
         }
 
         /// <summary>
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Opens the batch spreadsheet through ExportItems and returns true only on success. Every
         /// failure path leaves its reason in gk. A thrown exception also increments the error count
-        /// MUwWw.
+        /// taskErrorCount.
         /// </summary>
         private bool CreateSpreadsheet()
         {
@@ -605,7 +605,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                MUwWw++;
+                taskErrorCount++;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
                 // When the batch file is absent, gk gets the fixed agz text instead of the
                 // exception message.
