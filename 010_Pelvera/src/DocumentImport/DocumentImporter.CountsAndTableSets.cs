@@ -146,7 +146,7 @@ namespace DocumentImport
 			fl = 0;
 			fm = 0;
 			overwrittenCount = 0;
-			HFGYp = 0;
+			failedCount = 0;
 			fo = ExportResult.Incomplete;
 
 			xmw2z = "";
@@ -736,13 +736,13 @@ namespace DocumentImport
 				{
 					// Seventeen values in the same order as the seventeen columns of S7Jev. A
 					// mismatch fails the add and is logged below.
-					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo);
+					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo);
 					TBRI1Z = XPmaEZ;
 					et = libraryName;
 				}
 				else
 				{
-                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo};
+                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo};
 				}
 
 				S7Jev.AcceptChanges();

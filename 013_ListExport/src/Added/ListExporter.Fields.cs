@@ -240,7 +240,7 @@ namespace ListExport
         private string gu;
         private string gv;
         private bool hasDateTokens;
-        private int HFGYp;
+        private int failedCount;
         private string hh;
         private string hv;
         private FieldSpec inheritedPermissionColumn;

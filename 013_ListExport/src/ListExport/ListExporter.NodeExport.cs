@@ -644,10 +644,10 @@ namespace ListExport
                 // set no branch result, for example the unrecognised type handled just above.
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
                 {
-                    // A positive HFGYp takes the same status text as CouldntContinue even when the
-                    // result is Complete; when HFGYp is zero, ej being false means every object
+                    // A positive failedCount takes the same status text as CouldntContinue even when the
+                    // result is Complete; when failedCount is zero, ej being false means every object
                     // was left out by the list rule.
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                     {
                         du = StringTable.ReadStringAt16052Len168();
                     }
@@ -1000,7 +1000,7 @@ namespace ListExport
 
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                     {
                         du = StringTable.ReadStringAt16052Len168();
                     }

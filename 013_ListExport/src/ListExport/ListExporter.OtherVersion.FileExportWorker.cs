@@ -807,7 +807,7 @@ namespace ListExport
                     // update the final status message of the export process
                     if (xo.ja == ExportResult.Complete || xo.ja == ExportResult.None)
                     {
-                        if (xo.HFGYp > 0)
+                        if (xo.failedCount > 0)
                         {
                             xo.hn = ExportStrings.б();
                         }

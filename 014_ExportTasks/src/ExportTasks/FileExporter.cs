@@ -55,7 +55,7 @@ namespace ExportTasks
                 this.Destination = this.SourceKey;
                 string folderId = await this.tf.__n3a21fcf66279c01ec0056d00();
                 this.FileKey = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(folderId);
-                // An empty key is recorded as a failure and counted in HFGYp, but initialisation
+                // An empty key is recorded as a failure and counted in failedCount, but initialisation
                 // continues and the remaining fields are still filled.
                 if(string.IsNullOrEmpty(this.FileKey))
                 {

@@ -847,7 +847,7 @@ namespace ListUpdaterEngine
                     if (this.bWxRE < 0 || this.xmw2z != string.Empty) // if an error has occured (other than informational update)
                     {
                         // this is a failed export - switch failed counter
-                        HFGYp++;
+                        failedCount++;
                         this.taskErrorCount++;
                         // Persist error log when it have error messages
                         this.WriteError();
@@ -975,7 +975,7 @@ namespace ListUpdaterEngine
             this.kd = 0;
 
             // Counting of failed files
-            this.HFGYp = 0;
+            this.failedCount = 0;
             zU60U = UpdateResult.Incomplete;
             
             // reset error log columns

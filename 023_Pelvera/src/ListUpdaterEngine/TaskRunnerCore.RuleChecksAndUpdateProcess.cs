@@ -895,11 +895,11 @@ namespace ListUpdaterEngine
                     {
                         try
                         {
-                            // UpdateResult.None with HFGYp above zero is reported with the same
+                            // UpdateResult.None with failedCount above zero is reported with the same
                             // status text as CouldntContinue.
                             if (zU60U == UpdateResult.Complete || zU60U == UpdateResult.None)
                             {
-                                if (HFGYp > 0 && zU60U == UpdateResult.None)
+                                if (failedCount > 0 && zU60U == UpdateResult.None)
                                 {
                                     jl = b.y.bcb();
                                 }

@@ -674,9 +674,9 @@ namespace ListUpdaterEngine
                             {
                                 if (zU60U == UpdateResult.Complete ||  zU60U == UpdateResult.DoneWithoutReport )
                                 {
-                                    // DoneWithoutReport with HFGYp above zero is reported as
+                                    // DoneWithoutReport with failedCount above zero is reported as
                                     // completed with errors, and not as success.
-                                    if (HFGYp > 0 && zU60U == UpdateResult.DoneWithoutReport)
+                                    if (failedCount > 0 && zU60U == UpdateResult.DoneWithoutReport)
                                     {
                                         ff = "Completed With Errors";
                                     }

@@ -598,7 +598,7 @@ namespace ListUpdaterEngine
                     // is written to both the progress file and the failure file.
                     if ((bWxRE < 0) || (xmw2z != string.Empty))
                     {
-                        HFGYp++;
+                        failedCount++;
                         taskErrorCount++;
 
                         YvqDpZ();
@@ -718,7 +718,7 @@ namespace ListUpdaterEngine
             hm = 0;
             hn = 0;
             ho = 0;
-            HFGYp = 0;
+            failedCount = 0;
             zU60U = TaskRunnerCore.UpdateResult.Incomplete;
             xmw2z = "";
             ha = "";

@@ -60,7 +60,7 @@ namespace Pelvera.SPListX.Exporting
                     // sLX8l before the track row is saved.
                     if (bWxRE < 0 || xmw2z != string.Empty)
                     {
-                        HFGYp++;
+                        failedCount++;
                         taskErrorCount++;
                         LogWebRequest();
                         TrackExportOptions();
@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
             ma = 0;
             mc = 0;
             overwrittenCount = 0;
-            HFGYp = 0;
+            failedCount = 0;
             lf = "";
             OOkLy = 1;
             mh = ExportResult.Incomplete;
@@ -613,14 +613,14 @@ namespace Pelvera.SPListX.Exporting
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
                     ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky);
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, failedCount, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
                     ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky};
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, failedCount, kx, xmw2z, mh, ky};
                 }
                 S7Jev.AcceptChanges();
                 ke.AcceptChanges();

@@ -57,7 +57,7 @@ namespace Pelvera.SPListX.Exporting
                     // makes Rows.Add throw, and the catch below would hide it.
                     ZKG82Z = S7Jev.Rows.Add(new object[]{dv, E1WXf.ToLower(), dz,
                         stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb, fc, fd,
-                        NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,xmw2z,fl,ed});
+                        NNjy9, fe, ff, overwrittenCount, fh,failedCount,ec,xmw2z,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
                     // instead of adding another.
                     TBRI1Z = stringFieldValue;
@@ -70,7 +70,7 @@ namespace Pelvera.SPListX.Exporting
                     // above.
                     ZKG82Z.ItemArray = new object[]{dv, E1WXf.ToLower(), dz,
                     stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb,
-                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,xmw2z,fl,ed};
+                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,failedCount,ec,xmw2z,fl,ed};
                 }
                 // Accepting changes on both the table and its data set before writing means the
                 // XML holds only current values, with no row-state or before-image entries.

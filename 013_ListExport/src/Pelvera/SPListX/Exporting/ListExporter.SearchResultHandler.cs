@@ -133,10 +133,10 @@ namespace Pelvera.SPListX.Exporting
 					{
 						tc.AkYR6();
 					}
-					// A finished run reports aep when HFGYp is above zero and aeq otherwise.
+					// A finished run reports aep when failedCount is above zero and aeq otherwise.
 					if ((ListExporter.ExportResult.Complete == tc.mh) || (ListExporter.ExportResult.CompletedWithFailures == tc.mh))
 					{
-						if (tc.HFGYp > 0)
+						if (tc.failedCount > 0)
 						{
 							tc.kx = bg.aep();
 						}

@@ -347,11 +347,11 @@ namespace Pelvera.SPListX.Exporting
                 }
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                 // An unset result (zero) is treated like Complete here, so a run where no object
-                // type branch assigned a result still gets a final status chosen from HFGYp and
+                // type branch assigned a result still gets a final status chosen from failedCount and
                 // lm.
                 if (mh == ExportResult.Complete || mh == 0)
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                         kx = bg.aep();
                     else if (lm == false)
                         kx = bg.bal();
@@ -599,7 +599,7 @@ namespace Pelvera.SPListX.Exporting
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                 if (mh == ExportResult.Complete || mh == 0)
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                         kx = bg.aep();
                     else if (lm == false)
                         kx = bg.bal();

@@ -284,7 +284,7 @@ namespace Pelvera.SPListX.Exporting
                 // earlier processing. It then gets the same status text as Complete.
                 if (fl == ExportResult.Complete || fl == ExportResult.Incomplete)
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                         ec = b.ar.ahq();
                     else if (!er)
                         ec = b.ar.ahr();
