@@ -135,7 +135,7 @@ namespace DocumentImport
 		/// </summary>
 		private void ResetCounters()
 		{
-			SYKVk = 0.0;
+			totalSize = 0.0;
 			fh = 0.0;
 			fL1G9 = 0.0;
 			VQ4KzZ = 0;
@@ -736,13 +736,13 @@ namespace DocumentImport
 				{
 					// Seventeen values in the same order as the seventeen columns of S7Jev. A
 					// mismatch fails the add and is logged below.
-					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo);
+					ZKG82Z = S7Jev.Rows.Add(eu, XPmaEZ, currentPath, libraryName, totalSize, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo);
 					TBRI1Z = XPmaEZ;
 					et = libraryName;
 				}
 				else
 				{
-                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo};
+                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, totalSize, fh, VQ4KzZ, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo};
 				}
 
 				S7Jev.AcceptChanges();

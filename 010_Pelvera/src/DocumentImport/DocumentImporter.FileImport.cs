@@ -213,7 +213,7 @@ namespace DocumentImport
                 // Both counters are advanced before any validation. A file that fails the checks
                 // below is still counted.
                 this.VQ4KzZ += 1;
-                this.SYKVk += this.cz;
+                this.totalSize += this.cz;
                 this.cx = SourceFileData.Exists;
 
                 if (this.cx)

@@ -639,7 +639,7 @@ namespace a
 
                                                     fk++;
 
-                                                    SYKVk += gw;
+                                                    totalSize += gw;
 
                                                     // The metadata comes from the item's current
                                                     // properties merged with this version's properties.
@@ -650,7 +650,7 @@ namespace a
                                                     if (copied)
                                                     {
                                                         // fg adds up bytes actually copied, for the
-                                                        // statistics. SYKVk was already raised before the
+                                                        // statistics. totalSize was already raised before the
                                                         // copy, so it also counts attempts that failed.
                                                         fg += version.Size;
                                                         E0Sjd += (ulong)gw;
@@ -720,7 +720,7 @@ namespace a
                                         // have already gone, including this current one.
                                         if (czm && !gu && ti(versionCount))
                                         {
-                                            SYKVk += gw;
+                                            totalSize += gw;
                                             gv = true;
 
                                             GkkO9Z(currentList, sourceFile.ListItemProperties, sourceFile.Properties, true);
@@ -971,7 +971,7 @@ namespace a
 
                                                     fk++;
 
-                                                    SYKVk += gw;
+                                                    totalSize += gw;
 
                                                     // The item version's own properties are passed as
                                                     // both the item data and the version data.
@@ -1030,7 +1030,7 @@ namespace a
                                     {
                                         if (czm && !gu && ti(versionCount))
                                         {
-                                            SYKVk += gw;
+                                            totalSize += gw;
                                             gv = true;
 
                                             GkkO9Z(currentList, sourceItem.ListItemProperties, sourceItem.Properties, true);

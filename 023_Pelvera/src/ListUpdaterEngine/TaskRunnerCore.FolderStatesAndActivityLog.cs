@@ -957,7 +957,7 @@ namespace ListUpdaterEngine
         {
             // Resets all counters and clears the error columns at the start of a run; jm records
             // the start time, which is written in every log row.
-            this.SYKVk = 0;
+            this.totalSize = 0;
             this.jq = 0;
             VQ4KzZ = 0;
             WgTMFZ = 0;

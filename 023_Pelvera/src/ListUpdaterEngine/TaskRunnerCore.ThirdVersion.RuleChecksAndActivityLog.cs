@@ -705,7 +705,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void lr()
         {
-            SYKVk = 0d;
+            totalSize = 0d;
             hg = 0d;
             VQ4KzZ = 0;
             WgTMFZ = 0;

@@ -259,7 +259,7 @@ namespace Pelvera.SPListX.Exporting
                                                         // pass the filter. Skipped versions leave isSkipped
                                                         // untouched.
                                                         ly++;  
-                                                        SYKVk += jc; 
+                                                        totalSize += jc; 
                                                         jg = true;
                                                         isSkipped = false;
 
@@ -409,7 +409,7 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (bqj)
                                             {
-                                                SYKVk += jc;
+                                                totalSize += jc;
                                                 lt = jc;
                                                 jg = true;
                                                 isSkipped = false;
@@ -1109,7 +1109,7 @@ namespace Pelvera.SPListX.Exporting
                                 jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
                                 lc = jc.ToString();
 
-                                SYKVk += jc;
+                                totalSize += jc;
                                 lt = jc;
                                 
 
@@ -1139,7 +1139,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         lc = jc.ToString();
 
-                                        SYKVk += jc;
+                                        totalSize += jc;
                                         lt = jc;
 
                                         E0Sjd += (ulong)jc;                                    

@@ -238,7 +238,7 @@ namespace Pelvera.SPListX.Exporting
         {
             // This resets every per-list counter and text field so values from a previous list
             // never leak into the next track row.
-            SYKVk = 0;
+            totalSize = 0;
             lp = 0;
             lw = 0;
             VQ4KzZ = 0;
@@ -612,14 +612,14 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
-                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, totalSize,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, failedCount, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
-                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, totalSize,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, failedCount, kx, xmw2z, mh, ky};
                 }
                 S7Jev.AcceptChanges();

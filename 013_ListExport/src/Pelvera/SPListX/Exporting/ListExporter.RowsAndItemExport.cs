@@ -658,7 +658,7 @@ namespace Pelvera.SPListX.Exporting
                                                 this.gr = jq(t_versionItemSPListX.__naca6d4e37debfe7d592652fd());
                                                 this.eh = this.gr.ToString();
                                                 fd++;
-                                                this.SYKVk = this.SYKVk + this.gr;
+                                                this.totalSize = this.totalSize + this.gr;
                                                 this.gu = true;
                                                 isRevert = false;
 
@@ -776,7 +776,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 if (this.azy)
                                 {
-                                    this.SYKVk += this.gr;
+                                    this.totalSize += this.gr;
                                     this.ey += this.gr;
                                     this.gu = true;
                                     isRevert = false;
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
                                         String latestVersionLabel = this.ei.Replace(b.ar.acj(), "");
                                         versionFolderName = wJ3qdZ(t_ItemSPListX, latestVersionLabel);
                                         this.fd += 1;
-                                        this.SYKVk = this.SYKVk + this.gr;
+                                        this.totalSize = this.totalSize + this.gr;
                                         // When this name fails validation, no file is written for
                                         // the latest version.
                                         if (PathValidator.__n6dbb310a0f34c2517729254c(versionFolderName))

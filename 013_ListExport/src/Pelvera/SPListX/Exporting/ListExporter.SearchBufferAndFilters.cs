@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
                     // exactly; adding or moving a field here without changing the table schema
                     // makes Rows.Add throw, and the catch below would hide it.
                     ZKG82Z = S7Jev.Rows.Add(new object[]{dv, E1WXf.ToLower(), dz,
-                        stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb, fc, fd,
+                        stringFieldValue, writtenFileName, en, totalSize, eu, VQ4KzZ, ez, fa, fb, fc, fd,
                         NNjy9, fe, ff, overwrittenCount, fh,failedCount,ec,xmw2z,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
                     // instead of adding another.
@@ -69,7 +69,7 @@ namespace Pelvera.SPListX.Exporting
                     // in this array must stay in the same order as the ones used by Rows.Add
                     // above.
                     ZKG82Z.ItemArray = new object[]{dv, E1WXf.ToLower(), dz,
-                    stringFieldValue, writtenFileName, en, SYKVk, eu, VQ4KzZ, ez, fa, fb,
+                    stringFieldValue, writtenFileName, en, totalSize, eu, VQ4KzZ, ez, fa, fb,
                     fc, fd, NNjy9, fe, ff, overwrittenCount,fh,failedCount,ec,xmw2z,fl,ed};
                 }
                 // Accepting changes on both the table and its data set before writing means the
