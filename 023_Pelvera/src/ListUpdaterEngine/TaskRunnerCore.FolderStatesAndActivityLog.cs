@@ -856,7 +856,7 @@ namespace ListUpdaterEngine
                     }
                     // Status "1300" is reported through nk, then the error columns are cleared so
                     // the next record does not carry this row's errors.
-                    zU60U = UpdateResult.Incomplete;
+                    updateResult = UpdateResult.Incomplete;
                     jl = "1300";
                     this.nk();
                     jl = string.Empty;
@@ -976,7 +976,7 @@ namespace ListUpdaterEngine
 
             // Counting of failed files
             this.failedCount = 0;
-            zU60U = UpdateResult.Incomplete;
+            updateResult = UpdateResult.Incomplete;
             
             // reset error log columns
             xmw2z = string.Empty;

@@ -897,9 +897,9 @@ namespace ListUpdaterEngine
                         {
                             // UpdateResult.None with failedCount above zero is reported with the same
                             // status text as CouldntContinue.
-                            if (zU60U == UpdateResult.Complete || zU60U == UpdateResult.None)
+                            if (updateResult == UpdateResult.Complete || updateResult == UpdateResult.None)
                             {
-                                if (failedCount > 0 && zU60U == UpdateResult.None)
+                                if (failedCount > 0 && updateResult == UpdateResult.None)
                                 {
                                     jl = b.y.bcb();
                                 }
@@ -908,15 +908,15 @@ namespace ListUpdaterEngine
                                     jl = b.y.ars();
                                 }
                             }
-                            else if (zU60U == UpdateResult.CouldntContinue)
+                            else if (updateResult == UpdateResult.CouldntContinue)
                             {
                                 jl = b.y.bcb();
                             }
-                            else if (zU60U == UpdateResult.InCompleteByEvalLimit)
+                            else if (updateResult == UpdateResult.InCompleteByEvalLimit)
                             {
                                 jl = b.y.art();
                             }
-                            else if (zU60U == UpdateResult.InCompleteByCancellation)
+                            else if (updateResult == UpdateResult.InCompleteByCancellation)
                             {
                                 jl = b.y.aru();
                             }
@@ -928,7 +928,7 @@ namespace ListUpdaterEngine
                             nk();
                             // Eval-limit and cancellation results stop the whole batch, not just
                             // this row.
-                            if (zU60U == UpdateResult.InCompleteByEvalLimit || zU60U == UpdateResult.InCompleteByCancellation)
+                            if (updateResult == UpdateResult.InCompleteByEvalLimit || updateResult == UpdateResult.InCompleteByCancellation)
                             {
                                 break;
                             }

@@ -672,11 +672,11 @@ namespace ListUpdaterEngine
                         {
                             try
                             {
-                                if (zU60U == UpdateResult.Complete ||  zU60U == UpdateResult.DoneWithoutReport )
+                                if (updateResult == UpdateResult.Complete ||  updateResult == UpdateResult.DoneWithoutReport )
                                 {
                                     // DoneWithoutReport with failedCount above zero is reported as
                                     // completed with errors, and not as success.
-                                    if (failedCount > 0 && zU60U == UpdateResult.DoneWithoutReport)
+                                    if (failedCount > 0 && updateResult == UpdateResult.DoneWithoutReport)
                                     {
                                         ff = "Completed With Errors";
                                     }
@@ -685,15 +685,15 @@ namespace ListUpdaterEngine
                                         ff = "Completed Successfully";
                                     }
                                 }
-                                else if (zU60U == UpdateResult.CouldntContinue ) 
+                                else if (updateResult == UpdateResult.CouldntContinue ) 
                                 {
                                     ff = "Completed With Errors";
                                 }
-                                else if (zU60U == UpdateResult.InCompleteByEvalLimit ) 
+                                else if (updateResult == UpdateResult.InCompleteByEvalLimit ) 
                                 {
                                     ff = "Job InComplete.. Evaluation Period Expired";
                                 }
-                                else if (zU60U == UpdateResult.InCompleteByCancellation ) 
+                                else if (updateResult == UpdateResult.InCompleteByCancellation ) 
                                 {
                                     ff = "Job InComplete.. Interrupted By User";
                                 }
@@ -705,7 +705,7 @@ namespace ListUpdaterEngine
                                 ji();
                                 // An expired evaluation period or a user cancel stops the whole
                                 // run after this row's status is written.
-                                if ( zU60U == UpdateResult.InCompleteByEvalLimit || zU60U == UpdateResult.InCompleteByCancellation)
+                                if ( updateResult == UpdateResult.InCompleteByEvalLimit || updateResult == UpdateResult.InCompleteByCancellation)
                                 {
                                     break;    
                                 }
@@ -868,7 +868,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Finds the folder that belongs to the target and, when the row gives FileLoc, moves to a
         /// subfolder under it. It then finds the item by key value and runs the update. It returns
-        /// false only when that subfolder cannot be created. Otherwise it sets zU60U and returns
+        /// false only when that subfolder cannot be created. Otherwise it sets updateResult and returns
         /// true.
         /// </summary>
         internal bool ProcessTargetObject(object targetResult, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType)
@@ -956,19 +956,19 @@ namespace ListUpdaterEngine
                     // then the evaluation limit. Only when all three pass is the result Complete.
                     if ((!aww ))
                     {
-                        zU60U = UpdateResult.CouldntContinue;
+                        updateResult = UpdateResult.CouldntContinue;
                     }
                     else if (awx)
                     {
-                        zU60U = UpdateResult.InCompleteByCancellation;
+                        updateResult = UpdateResult.InCompleteByCancellation;
                     }
                     else if (!EvalRestrictor.CanAllowFileImport)
                     {
-                        zU60U = UpdateResult.InCompleteByEvalLimit;
+                        updateResult = UpdateResult.InCompleteByEvalLimit;
                     }
                     else
                     {
-                        zU60U = UpdateResult.Complete;
+                        updateResult = UpdateResult.Complete;
                     }
                     return true;
             

@@ -609,7 +609,7 @@ namespace ListUpdaterEngine
                     }
 
                     // The state is reset so that the next item starts as Incomplete.
-                    zU60U = TaskRunnerCore.UpdateResult.Incomplete;
+                    updateResult = TaskRunnerCore.UpdateResult.Incomplete;
 
                     ha = u.ws();
                     lx();
@@ -719,7 +719,7 @@ namespace ListUpdaterEngine
             hn = 0;
             ho = 0;
             failedCount = 0;
-            zU60U = TaskRunnerCore.UpdateResult.Incomplete;
+            updateResult = TaskRunnerCore.UpdateResult.Incomplete;
             xmw2z = "";
             ha = "";
             // The start time of the item is taken from local time.
