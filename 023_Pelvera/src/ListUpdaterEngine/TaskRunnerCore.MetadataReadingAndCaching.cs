@@ -167,7 +167,7 @@ namespace ListUpdaterEngine
             {
                 go = new System.Collections.Generic.List<System.Data.DataColumn>();
                 _folderMetadataTable = new System.Data.DataTable();
-                rNk5c = new System.Data.DataTable();
+                _fileMetadataTable = new System.Data.DataTable();
                 System.Data.DataColumn dc = null;
                 // Builds one-row tables from the fixed folder and file settings. A row is added
                 // only if at least one column exists, so an empty list gives a table with no rows.
@@ -186,24 +186,24 @@ namespace ListUpdaterEngine
                 {
                     _folderMetadataTable.Rows.Add(dr);
                 }
-                dr = rNk5c.NewRow();
+                dr = _fileMetadataTable.NewRow();
                 foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata FileMetadata in gn.FileMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = FileMetadata.ColumnName;
-                    rNk5c.Columns.Add(dc);
+                    _fileMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = FileMetadata.Value;
                 }
                 if (gn.FileMetadataColumns != null && gn.FileMetadataColumns.Count > 0)
                 {
-                    rNk5c.Rows.Add(dr);
+                    _fileMetadataTable.Rows.Add(dr);
                 }
                 // go lists the folder columns first, then the file columns, in settings order.
                 foreach (System.Data.DataColumn column in _folderMetadataTable.Columns)
                 {
                     go.Add(column);
                 }
-                foreach (System.Data.DataColumn column in rNk5c.Columns)
+                foreach (System.Data.DataColumn column in _fileMetadataTable.Columns)
                 {
                     go.Add(column);
                 }

@@ -479,9 +479,9 @@ namespace ListUpdaterEngine
 						rows = new DataRow[] { this.gl.Lookup.axl.Rows[0] };
 					}
 				}
-				else if (this.ZLQ3L == a.y.ώ() && this.rNk5c != null && this.rNk5c.Rows.Count > 0)
+				else if (this.ZLQ3L == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)
 				{
-					rows = new DataRow[] { this.rNk5c.Rows[0] };
+					rows = new DataRow[] { this._fileMetadataTable.Rows[0] };
 				}
 			}
 			catch (Exception ex)

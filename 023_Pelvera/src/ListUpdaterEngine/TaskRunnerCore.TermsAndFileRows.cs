@@ -725,9 +725,9 @@ namespace ListUpdaterEngine
 				}
 				else if (ZLQ3L == b.y.Ћ())
 				{
-					if ((rNk5c != null) && (rNk5c.Rows.Count > 0))
+					if ((_fileMetadataTable != null) && (_fileMetadataTable.Rows.Count > 0))
 					{
-						rows = new DataRow[] { rNk5c.Rows[0] };
+						rows = new DataRow[] { _fileMetadataTable.Rows[0] };
 					}
 				}
 

@@ -744,10 +744,10 @@ namespace ListUpdaterEngine
                 return false;
             }
 
-            // In this mode, an empty rNk5c table skips every action except Delete and
+            // In this mode, an empty _fileMetadataTable table skips every action except Delete and
             // DeleteAttachments, with status 20.
             if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
-                rNk5c != null && rNk5c.Rows.Count <= 0)
+                _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 bWxRE = 20;
                 ha = u.adx();
@@ -926,7 +926,7 @@ namespace ListUpdaterEngine
             }
 
             if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
-                rNk5c != null && rNk5c.Rows.Count <= 0)
+                _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 bWxRE = 20;
                 ha = u.adx();

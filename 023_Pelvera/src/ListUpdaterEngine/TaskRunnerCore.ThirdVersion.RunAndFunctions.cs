@@ -27,7 +27,7 @@ namespace ListUpdaterEngine
             {
                 fm = new List<DataColumn>(); 
                 this._folderMetadataTable = new System.Data.DataTable();
-                this.rNk5c = new System.Data.DataTable();
+                this._fileMetadataTable = new System.Data.DataTable();
 
                 dc = null;
 
@@ -49,17 +49,17 @@ namespace ListUpdaterEngine
                 }
 
 
-                dr = rNk5c.NewRow();
+                dr = _fileMetadataTable.NewRow();
                 foreach (FileMetadata fileColumn in fl.FileMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = fileColumn.ColumnName;
-                    rNk5c.Columns.Add(dc);
+                    _fileMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = fileColumn.Value;
                 }
                 if (fl.FileMetadataColumns != null && fl.FileMetadataColumns.Count > 0)
                 {
-                    rNk5c.Rows.Add(dr);
+                    _fileMetadataTable.Rows.Add(dr);
 
                 }
 
@@ -68,7 +68,7 @@ namespace ListUpdaterEngine
                     fm.Add(dtc);
 
                 }
-                foreach (DataColumn dtc in rNk5c.Columns)
+                foreach (DataColumn dtc in _fileMetadataTable.Columns)
                 {
                     fm.Add(dtc);
 

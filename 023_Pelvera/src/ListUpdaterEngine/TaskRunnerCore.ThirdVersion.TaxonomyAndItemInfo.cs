@@ -596,8 +596,8 @@ namespace ListUpdaterEngine {
                         // is not tried and null is returned.
                         rows = new System.Data.DataRow[] { ooBIY.Rows[0] };
                     }
-                } else if (ZLQ3L == u.º() && rNk5c != null && rNk5c.Rows.Count > 0) {
-                    rows = new System.Data.DataRow[] { rNk5c.Rows[0] };
+                } else if (ZLQ3L == u.º() && _fileMetadataTable != null && _fileMetadataTable.Rows.Count > 0) {
+                    rows = new System.Data.DataRow[] { _fileMetadataTable.Rows[0] };
                 }
             } catch (System.Exception error) {
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.ud(), new object[] { error.Message, key });
