@@ -16,7 +16,7 @@ namespace App.Importing
         private Dictionary<CacheKey, string> aes;
         private Dictionary<DataColumn, CacheKey> aeo;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, jwPwW, aen, mflXy;
-        private List<CacheKey> aeg, SG0O7, dIif0;
+        private List<CacheKey> aeg, SG0O7, unmappedItems;
         private Dictionary<string, CacheKey> aep, aer;
         private Dictionary<CacheKey, StringCollection> aeq;
         private Dictionary<CacheKey, CacheKey> irKOQZ;

@@ -20,7 +20,7 @@ namespace App.Importing
         string sourcePath, targetPath;
 
         /// <summary>
-        /// Names in this list are excluded from dIif0 with a case-insensitive test, unlike
+        /// Names in this list are excluded from unmappedItems with a case-insensitive test, unlike
         /// processedNames.
         /// </summary>
         System.Collections.Generic.List<string> reservedNames;
@@ -109,10 +109,10 @@ namespace App.Importing
 
                 processedNames = new System.Collections.Generic.List<string>();
 
-                dIif0 = new List<CacheKey>();
+                unmappedItems = new List<CacheKey>();
 
 
-                // These two names, compared ignoring case, can never be put into dIif0. They must
+                // These two names, compared ignoring case, can never be put into unmappedItems. They must
                 // be added before the field loops run.
                 reservedNames.Add(ImportMessages.awg());
 
@@ -167,7 +167,7 @@ namespace App.Importing
 
                                         // A field whose d6vDpZ() equals
                                         // __n33dd9be01c7f2c7e64f0c2fe() has its d6vDpZ() recorded
-                                        // here, before the dIif0 check for the same field, so that
+                                        // here, before the unmappedItems check for the same field, so that
                                         // check then excludes it. List.Contains uses ordinal,
                                         // case-sensitive equality, so names that differ only in
                                         // case are treated as different.
@@ -233,7 +233,7 @@ namespace App.Importing
 
                                             // aeg is kept free of duplicates under CacheKey
                                             // equality. It backs MappedItems and is consulted
-                                            // before a field may enter dIif0.
+                                            // before a field may enter unmappedItems.
                                             if (
                                                 !aeg
                                                     .Contains(
@@ -323,7 +323,7 @@ namespace App.Importing
                                         {
                                             // A failure in special-field detection is logged and
                                             // reported with awn() but does not abandon the field;
-                                            // the dIif0 check below still runs for it.
+                                            // the unmappedItems check below still runs for it.
                                             Pelvera
                                                 .Windows
                                                 .Application
@@ -354,7 +354,7 @@ namespace App.Importing
                                         }
 
 
-                                        // A field enters dIif0 only when all of these hold:
+                                        // A field enters unmappedItems only when all of these hold:
                                         // __nebf296fcac8fda7c76028b0c() is true, its d6vDpZ() is
                                         // not a reserved name (ignoring case), it is not in aeg,
                                         // its d6vDpZ() is not in processedNames, and it is not
@@ -381,11 +381,11 @@ namespace App.Importing
                                                     .d6vDpZ()
                                             )
                                             &&
-                                            !dIif0
+                                            !unmappedItems
                                                 .Contains(listField)
                                         )
                                         {
-                                            dIif0
+                                            unmappedItems
                                                 .Add(listField);
                                         }
                                     }
@@ -400,7 +400,7 @@ namespace App.Importing
                             }
                             else
                             {
-                                // No source columns: nothing is added to aeo or aeg, so the dIif0
+                                // No source columns: nothing is added to aeo or aeg, so the unmappedItems
                                 // check below has no need to test aeg.
                                 foreach (
                                     CacheKey
@@ -542,11 +542,11 @@ namespace App.Importing
                                                     .d6vDpZ()
                                             )
                                             &&
-                                            !dIif0
+                                            !unmappedItems
                                                 .Contains(listField)
                                         )
                                         {
-                                            dIif0
+                                            unmappedItems
                                                 .Add(listField);
                                         }
 
@@ -794,11 +794,11 @@ namespace App.Importing
                                                 .d6vDpZ()
                                         )
                                         &&
-                                        !dIif0
+                                        !unmappedItems
                                             .Contains(listField)
                                     )
                                     {
-                                        dIif0
+                                        unmappedItems
                                             .Add(listField);
                                     }
                                 }
@@ -1062,7 +1062,7 @@ namespace App.Importing
                                             // The field goes into aeg even when mapping.type
                                             // matched none of the six types. Such a field is
                                             // recorded in no mapping dictionary but still never
-                                            // reaches dIif0.
+                                            // reaches unmappedItems.
                                             if (
                                                 !aeg
                                                     .Contains(
@@ -1177,7 +1177,7 @@ namespace App.Importing
 
 
                                         // Here aeg holds fields matched through a mapping, so a
-                                        // mapped field is kept out of dIif0.
+                                        // mapped field is kept out of unmappedItems.
                                         if (
                                             listField
                                                 .__nebf296fcac8fda7c76028b0c()
@@ -1198,11 +1198,11 @@ namespace App.Importing
                                                     .d6vDpZ()
                                             )
                                             &&
-                                            !dIif0
+                                            !unmappedItems
                                                 .Contains(listField)
                                         )
                                         {
-                                            dIif0
+                                            unmappedItems
                                                 .Add(listField);
                                         }
                                     }
@@ -1282,7 +1282,7 @@ namespace App.Importing
                                                 // the one that adds the column to aeo. If an earlier
                                                 // field already claimed the column, this field gains
                                                 // nothing from the direct match and can still end up
-                                                // in dIif0.
+                                                // in unmappedItems.
                                                 if (!aeo.ContainsKey(column))
                                                 {
                                                     aeo.Add(column, columnField);
@@ -1523,11 +1523,11 @@ namespace App.Importing
                                                     .d6vDpZ()
                                             )
                                             &&
-                                            !dIif0
+                                            !unmappedItems
                                                 .Contains(listField)
                                         )
                                         {
-                                            dIif0
+                                            unmappedItems
                                                 .Add(listField);
                                         }
                                     }
@@ -1601,7 +1601,7 @@ namespace App.Importing
         /// <summary>
         /// Returns the live list, not a copy; changes made by callers affect this instance.
         /// </summary>
-        public System.Collections.Generic.List<CacheKey> UnmappedItems { get { return dIif0; } }
+        public System.Collections.Generic.List<CacheKey> UnmappedItems { get { return unmappedItems; } }
 
         /// <summary>
         /// AsReadOnly wraps aeg without copying: later additions show through, but callers cannot
