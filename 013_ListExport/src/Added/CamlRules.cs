@@ -97,7 +97,7 @@ namespace App.ExportFilters
         /// <summary>Is null.</summary>
         public static RuleExpression br(string fieldName) { return Unary("IsNull", fieldName); }
         /// <summary>Is not null.</summary>
-        public static RuleExpression fR0Fw(string fieldName) { return Unary("IsNotNull", fieldName); }
+        public static RuleExpression IsNotNull(string fieldName) { return Unary("IsNotNull", fieldName); }
     }
 
     public static class RuleGroup

@@ -128,7 +128,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -181,7 +181,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -250,7 +250,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -301,7 +301,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -367,7 +367,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(compareOperator, a.y.ano()))
 				{
-					condition = a.qrUBcZ.fR0Fw(fieldName);
+					condition = a.qrUBcZ.IsNotNull(fieldName);
 				}
 				else if (string.Equals(compareOperator, a.y.anp()))
 				{

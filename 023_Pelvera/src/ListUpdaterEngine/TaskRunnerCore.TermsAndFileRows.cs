@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.bz(condition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -426,7 +426,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -496,7 +496,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -547,7 +547,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -614,7 +614,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(fileValueSourceType, b.y.ajc()))
 				{
-					result = a.qrUBcZ.fR0Fw(webUrl);
+					result = a.qrUBcZ.IsNotNull(webUrl);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.ajd()))
 				{

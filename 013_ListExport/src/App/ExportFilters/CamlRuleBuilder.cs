@@ -279,7 +279,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.fR0Fw(fieldName) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -359,7 +359,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.fR0Fw(fieldName) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -454,7 +454,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.fR0Fw(fieldName) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -532,7 +532,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.б()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.fR0Fw(fieldName) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.IsNotNull(fieldName) });
                     }
                     else if (string.Equals(operatorText, StringTable.я()))
                     {
@@ -668,7 +668,7 @@ namespace App.ExportFilters {
                 }
                 else if (string.Equals(operatorText, StringTable.б()))
                 {
-                    expression = RuleExpression.fR0Fw(fieldName);
+                    expression = RuleExpression.IsNotNull(fieldName);
                 }
                 else if (string.Equals(operatorText, StringTable.я()))
                 {
