@@ -24,7 +24,7 @@ namespace ExportRequests
         }
 
         /// <summary>Prepares a request to the source site: its sign-in cookies and time-out.</summary>
-        public void IJJr2(HttpWebRequest request)
+        public void AssociateCredentialConfiguration(HttpWebRequest request)
         {
             if (cookies != null) request.CookieContainer = cookies;
             if (timeout > 0) request.Timeout = timeout;

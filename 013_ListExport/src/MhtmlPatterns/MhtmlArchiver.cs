@@ -238,7 +238,7 @@ namespace WebContent
         httpWebRequest.ServicePoint.Expect100Continue = false;
         httpWebRequest.Proxy.Credentials =
           CredentialCache.DefaultNetworkCredentials;
-        requestManager.IJJr2(httpWebRequest);
+        requestManager.AssociateCredentialConfiguration(httpWebRequest);
         System.Net.HttpWebResponse httpWebResponse =
           (HttpWebResponse)httpWebRequest.GetResponse();
         // Accepts any status with a positive length, or OK with an unknown length such as chunked

@@ -209,7 +209,7 @@ namespace Encryption
 				request.Method = Strings.ªЯ();
 				request.Credentials = exporterCredentials;
 
-				ats.IJJr2(request);
+				ats.AssociateCredentialConfiguration(request);
 
 				// GetResponse throws for error status codes, so the flag is set only when the
 				// server returns a success response.
@@ -248,7 +248,7 @@ namespace Encryption
 				atl.Url = string.Concat(siteURL, Strings.ªЬ());
 				atl.Credentials = exporterCredentials;
 
-				ats.IJJr2(atl, siteURL);
+				ats.AssociateCredentialConfiguration(atl, siteURL);
 
 				SPServiceHeader spServiceHeader = new SPServiceHeader();
 				spServiceHeader.ServiceParity = spParity;
@@ -285,7 +285,7 @@ namespace Encryption
 				atm.Url = string.Concat(siteURL, Strings.ªЩ());
 				atm.Credentials = exporterCredentials;
 
-				ats.IJJr2(atm, siteURL);
+				ats.AssociateCredentialConfiguration(atm, siteURL);
 
 				XPlicaListManagement14.SPServiceHeader spServiceHeader = new XPlicaListManagement14.SPServiceHeader();
 				spServiceHeader.ServiceParity = spParity;
@@ -320,7 +320,7 @@ namespace Encryption
 				metaUpdaterService15.Url = string.Concat(siteURL, Strings.ªЦ());
 				metaUpdaterService15.Credentials = exporterCredentials;
 
-				ats.IJJr2(metaUpdaterService15, siteURL);
+				ats.AssociateCredentialConfiguration(metaUpdaterService15, siteURL);
 
 				XPlicaListManagement15.SPServiceHeader spServiceHeader = new XPlicaListManagement15.SPServiceHeader();
 				spServiceHeader.ServiceParity = spParity;

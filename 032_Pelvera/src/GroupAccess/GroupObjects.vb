@@ -195,7 +195,7 @@ Namespace GroupAccess
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.AwVhNZ(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
                     service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
-                    Me.a_SP_Context.oaEI1.IJJr2(service, Me.a_SP_Context.hzy)
+                    Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
                     userNodes = service.GetUserCollectionFromGroup(groupLogin)
                     ' Created before the response is checked, so a Nothing response gives an empty
@@ -280,7 +280,7 @@ Namespace GroupAccess
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                         service.Url = i.ServiceUrls.AwVhNZ(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
                         service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
-                        Me.a_SP_Context.oaEI1.IJJr2(service, Me.a_SP_Context.hzy)
+                        Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
                         roleNodes = service.GetRoleCollectionFromGroup(groupLogin)
                         ' Created only after the service call succeeds, so a failed call leaves
@@ -518,7 +518,7 @@ Namespace GroupAccess
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                         service.Url = i.ServiceUrls.AwVhNZ(Me.b_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
                         service.Credentials = Me.b_SP_Context.oaEI1.Kvmqi
-                        Me.b_SP_Context.oaEI1.IJJr2(service, Me.b_SP_Context.hzy)
+                        Me.b_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.b_SP_Context.hzy)
 
                         roleNodes = service.GetRoleCollectionFromUser(userLogin)
 
@@ -678,7 +678,7 @@ Namespace GroupAccess
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.AwVhNZ(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
                     service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
-                    Me.c_SP_Context.oaEI1.IJJr2(service, siteUrl)
+                    Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
 
                     Dim principal As Pelvera.SharePoint.Remoting.PeopleManagement.PrincipalInfo = Me.c_SP_Context.q7kwi(userLogin)
                     If Not principal Is Nothing Then
@@ -734,7 +734,7 @@ Namespace GroupAccess
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.AwVhNZ(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
                     service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
-                    Me.c_SP_Context.oaEI1.IJJr2(service, siteUrl)
+                    Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
 
                     ' A failing removal stops the loop. Roles already removed stay removed, and
                     ' the result is False. A Nothing response also lands in the catch and returns

@@ -147,7 +147,7 @@ Public Class SessionFactory
     ''' An HttpWebRequest instance.
     ''' </param>
     Public Sub Authenticate(request As System.Net.HttpWebRequest)
-        Me.m_webApp.oaEI1.IJJr2(request)
+        Me.m_webApp.oaEI1.AssociateCredentialConfiguration(request)
     End Sub
 
     ''' <summary>
@@ -157,7 +157,7 @@ Public Class SessionFactory
     ''' A SoapHttpClientProtocol instance.
     ''' </param>
     Public Sub Authenticate(request As SoapHttpClientProtocol)
-        Me.m_webApp.oaEI1.IJJr2(request)
+        Me.m_webApp.oaEI1.AssociateCredentialConfiguration(request)
     End Sub
 
     ''' <summary>

@@ -80,7 +80,7 @@ Namespace SiteManagement
                     listService = New Lists()
                     listService.Url = String.Concat(ListContext.Context.jlo, MessageStrings.ή())
                     listService.Credentials = ListContext.Context.oaEI1.Kvmqi
-                    ListContext.Context.oaEI1.IJJr2(listService, ListContext.Context.jlo)
+                    ListContext.Context.oaEI1.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
 
                     resultNode = listService.GetListItems(FieldGuidText, Nothing, queryNode, viewFieldsNode, MessageStrings.jwe(), queryOptionsNode, Nothing)
                     ' The result is reloaded into its own document so the data element can be
@@ -350,7 +350,7 @@ Namespace SiteManagement
                         listService = New Lists()
                         listService.Url = String.Concat(ListContext.Context.jlo, MessageStrings.ή())
                         listService.Credentials = ListContext.Context.oaEI1.Kvmqi
-                        ListContext.Context.oaEI1.IJJr2(listService, ListContext.Context.jlo)
+                        ListContext.Context.oaEI1.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
 
                         resultNode = listService.GetListItems(ListContext.ListId.ToString(), Nothing, queryNode, viewFieldsNode, MessageStrings.gkq(), queryOptionsNode, Nothing)
                         responseDoc.LoadXml(String.Concat(MessageStrings.hfw(), resultNode.OuterXml))
@@ -494,7 +494,7 @@ Namespace SiteManagement
                     listService = New Lists()
                     listService.Url = String.Concat(ListContext.Context.jlo, MessageStrings.ή())
                     listService.Credentials = ListContext.Context.oaEI1.Kvmqi
-                    ListContext.Context.oaEI1.IJJr2(listService, ListContext.Context.jlo)
+                    ListContext.Context.oaEI1.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
 
                     resultNode = listService.GetListItems(ListContext.ListId.ToString(), Nothing, queryNode, viewFieldsNode, MessageStrings.jwe(), queryOptionsNode, Nothing)
                     responseDoc.LoadXml(String.Concat(MessageStrings.hfw(), resultNode.OuterXml))
