@@ -24,14 +24,14 @@ namespace ListUpdaterEngine
 			// item are ignored.
 			array = AfjeB(e.__na125081a0ea7a5c88b26f709());
 			// Both branches pick the row the same way; only this branch also passes the row to
-			// R18Bs before kp runs.
+			// CopySourceRow before kp runs.
 			if (ZLQ3L == b.y.aec())
 			{
 				if (array != null && array.Length != 0)
 				{
 					hi = true;
 					it = array[0];
-					R18Bs(it);
+					CopySourceRow(it);
 				}
 				else if (ooBIY != null)
 				{

@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                // The two flags are read once here, and R18Bs, kp, kq and FillRuleRow all do nothing
+                // The two flags are read once here, and CopySourceRow, kp, kq and FillRuleRow all do nothing
                 // unless at least one of them is set.
                 fy = gn.UpdateRuleSettings.ApplyImportCondition;
                 ZISES = gn.DeleteRuleSettings.ApplyImportCondition;
@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
                     {
                         // Clone copies the column schema of ooBIY but none of its rows. The cloned
                         // imported columns come first, ahead of the built-in columns added below.
-                        // R18Bs relies on this order when it copies a source row by position.
+                        // CopySourceRow relies on this order when it copies a source row by position.
                         XDP31 = ooBIY.Clone();
 
                         foreach (DataColumn dc in XDP31.Columns)
@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
         /// the cloned ooBIY columns, which come first in XDP31. Extra source values cause a throw,
         /// which is logged. Fewer values fill only the leading columns.
         /// </summary>
-        private void R18Bs(DataRow sourceRow)
+        private void CopySourceRow(DataRow sourceRow)
         {
             if (fy || ZISES)
             {
@@ -659,7 +659,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Fills the built-in columns of the pending row for one item. It can run before or after
-        /// R18Bs, kq or FillRuleRow, because each of them creates the row only if it is missing.
+        /// CopySourceRow, kq or FillRuleRow, because each of them creates the row only if it is missing.
         /// </summary>
         private void kp(DateTime created, DateTime modified, double size, string modBy, string appBy,
             string Status, string FileRef, string FileName, string ListGroup, string libName, string SiteUrl, bool isAdd)

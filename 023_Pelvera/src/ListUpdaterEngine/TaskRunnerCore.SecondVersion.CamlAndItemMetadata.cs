@@ -508,7 +508,7 @@ namespace ListUpdaterEngine
 			{
 				item.__nbcc0a91c7bd58cc4d081c7cc();
 			}
-			// In the um mode, the row is also passed to R18Bs before hq runs. The other two modes
+			// In the um mode, the row is also passed to CopySourceRow before hq runs. The other two modes
 			// only record the row.
 			if (this.ZLQ3L == a.y.um())
 			{
@@ -516,7 +516,7 @@ namespace ListUpdaterEngine
 				{
 					this.de = true;
 					this.en = rows[0];
-					this.R18Bs(this.en);
+					this.CopySourceRow(this.en);
 				}
 				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.FillRuleRow(item);

@@ -17,7 +17,7 @@ namespace ListUpdaterEngine
             // Only the first matching row is used later; extra rows with the same key are ignored.
             matchingRows = AfjeB(e.__na125081a0ea7a5c88b26f709());
             // Both branches record the match the same way; only this branch also passes the row to
-            // R18Bs before hq runs.
+            // CopySourceRow before hq runs.
             if (ZLQ3L == a.y.um())
             {
                 if (((matchingRows != null) 
@@ -25,7 +25,7 @@ namespace ListUpdaterEngine
                 {
                     this.de = true;
                     this.en = matchingRows[0];
-                    this.R18Bs(this.en);
+                    this.CopySourceRow(this.en);
                 }
                 else
                 {

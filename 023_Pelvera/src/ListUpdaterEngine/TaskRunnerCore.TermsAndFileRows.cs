@@ -763,8 +763,8 @@ namespace ListUpdaterEngine
 				{
 					hi = true;
 					it = rows[0];
-					// Only this mode passes the row to R18Bs before kp runs.
-					R18Bs(it);
+					// Only this mode passes the row to CopySourceRow before kp runs.
+					CopySourceRow(it);
 				}
 				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
 				FillRuleRow(spFile);

@@ -36,7 +36,7 @@ namespace ListUpdaterEngine
                 }
             }
 
-            // Only this branch calls R18Bs with the matched row. The branch below records the row
+            // Only this branch calls CopySourceRow with the matched row. The branch below records the row
             // but skips that call.
             if (ZLQ3L == u.ua())
             {
@@ -44,7 +44,7 @@ namespace ListUpdaterEngine
                 {
                     eb = true;
                     fe = rows[0];
-                    R18Bs(fe);
+                    CopySourceRow(fe);
                 }
                 // Both branches pass the same arguments with a final false. Keep the two calls
                 // identical so that each mode sees the same state.
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
                 {
                     eb = true;
                     fe = rows[0];
-                    R18Bs(fe);
+                    CopySourceRow(fe);
                 }
                 lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 FillRuleRow(item);
