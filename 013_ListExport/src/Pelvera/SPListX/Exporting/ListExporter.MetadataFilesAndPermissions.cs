@@ -387,7 +387,7 @@ namespace Pelvera.SPListX.Exporting
                                                 MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.__n092b58ae8835945738faf618());
                                                 // A new file restarts both row counters at 1.
                                                 MetadataFileWriter.bqx = 1;
-                                                OpPMz = 1;
+                                                resumeRowNumber = 1;
                                                 ph(list);
                                                 var relativePath = null as string;
                                                 lh = MetadataFileWriter.FileName;
@@ -614,11 +614,11 @@ namespace Pelvera.SPListX.Exporting
                                         metadataFilePath = string.Format(bg.aez(), hw.Metadata.MetadataFileExportPath, metadataFileName, hw.Metadata.MetadataFileFormat);
                                         // A file that exists and is known to oq is resumed. It is
                                         // opened under the stored name hu with the stored mode
-                                        // QjnIy, and row numbering continues from OpPMz.
+                                        // QjnIy, and row numbering continues from resumeRowNumber.
                                         if (System.IO.File.Exists(metadataFilePath) && oq(list.__na125081a0ea7a5c88b26f709(), System.Guid.Empty, metadataFilePath))
                                         {
                                             {
-                                                MetadataFileWriter.bqx = OpPMz;
+                                                MetadataFileWriter.bqx = resumeRowNumber;
                                                 MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, hu, list.BYp5WZ(), System.IO.FileMode.Open, true, QjnIy);
                                                 ph(list);
                                             }
@@ -878,10 +878,10 @@ namespace Pelvera.SPListX.Exporting
                                             // A counter that is missing or cannot be parsed falls
                                             // back to 1, so a resumed file never starts numbering
                                             // from 0.
-                                            if (!int.TryParse(dataRow[bg.ata()].ToString(), out OpPMz))
+                                            if (!int.TryParse(dataRow[bg.ata()].ToString(), out resumeRowNumber))
                                             {
                                                 {
-                                                    OpPMz = 1;
+                                                    resumeRowNumber = 1;
                                                 }
                                             }
                                         }
@@ -889,7 +889,7 @@ namespace Pelvera.SPListX.Exporting
                                     catch (System.Exception ex)
                                     {
                                         {
-                                            OpPMz = 1;
+                                            resumeRowNumber = 1;
                                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.aze(), ex.Message);
                                         }
                                     }

@@ -106,14 +106,14 @@ namespace Pelvera.SPListX.Exporting
                             }
                             metadataFilePath = string.Format(b.ar.agm(), this.fz.Metadata.MetadataFileExportPath, metadataFileName, this.fz.Metadata.MetadataFileFormat);
                             // The && keeps jo from running unless the file exists. jo must run
-                            // before Open because it fills fv, QjnIy and OpPMz from the saved row.
+                            // before Open because it fills fv, QjnIy and resumeRowNumber from the saved row.
                             // The writer is then reopened under the stored name fv rather than
                             // metadataFileName, and with QjnIy in place of ZLQ3L.
                             if (File.Exists(metadataFilePath) && this.jo(p_list, Guid.Empty, metadataFilePath))
                             {
                                 // Unlike the two branches below, this branch does not set em, call
                                 // oENLoZ or write the field definition file.
-                                this.MetadataFileWriter.azn = this.OpPMz;
+                                this.MetadataFileWriter.azn = this.resumeRowNumber;
                                 this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, this.fv, p_list.BYp5WZ(), FileMode.Open, true, this.QjnIy);
                                 this.ke(p_list);
                             }
@@ -278,7 +278,7 @@ namespace Pelvera.SPListX.Exporting
        private Boolean jo(ExportList p_list, Guid p_guid, String p_filePath)
         {
             // Returns true when zTROh holds a row keyed by list name, p_guid and file path, after
-            // copying fv, QjnIy and OpPMz from it. Returns false when the table is empty, no row
+            // copying fv, QjnIy and resumeRowNumber from it. Returns false when the table is empty, no row
             // matches, or the lookup throws. Rows.Find needs a three-column primary key in that
             // order.
             Boolean result = false;
@@ -293,16 +293,16 @@ namespace Pelvera.SPListX.Exporting
                         this.QjnIy = dr[b.ar.zn()].ToString();
                         try
                         {
-                            // A value that is not an integer gives OpPMz 1, and the row still
+                            // A value that is not an integer gives resumeRowNumber 1, and the row still
                             // counts as found.
-                            if (!int.TryParse(dr[b.ar.zh()].ToString(), out this.OpPMz))
+                            if (!int.TryParse(dr[b.ar.zh()].ToString(), out this.resumeRowNumber))
                             {
-                                this.OpPMz = 1;
+                                this.resumeRowNumber = 1;
                             }
                         }
                         catch (Exception ex)
                         {
-                            this.OpPMz = 1;
+                            this.resumeRowNumber = 1;
                             Log.eWkNW().WriteToLog(b.ar.vl(), b.ar.agi(), ex.Message);
                         }
                         result = true;

@@ -813,7 +813,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
                                 MetadataFileWriter.azn = 1;
-                                OpPMz = 1;
+                                resumeRowNumber = 1;
                                 ke(eListManager);
                                 string metadataFileTitle = null;
                                 em = MetadataFileWriter.FileName;
