@@ -66,7 +66,7 @@ namespace DocumentImport {
                 {
                     if (ooBIY != null)
                     {
-                        EAyJs = FindMetadataRows(KSsPu);
+                        metadataRows = FindMetadataRows(KSsPu);
                     }
                 }
                 else if (batchMode == Resources.ResourceStrings.azn())
@@ -77,11 +77,11 @@ namespace DocumentImport {
                         {
                             // When the batch file is current, its first row is used directly and
                             // no search is made.
-                            EAyJs = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
+                            metadataRows = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
                         }
                         else
                         {
-                            EAyJs = FindMetadataRows(KSsPu);
+                            metadataRows = FindMetadataRows(KSsPu);
                         }
                     }
                 }
@@ -89,13 +89,13 @@ namespace DocumentImport {
                 {
                     // Unlike the other modes, this one does not test ooBIY for null first, so it
                     // needs a loaded table with at least one row.
-                    EAyJs = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
+                    metadataRows = new global::System.Data.DataRow[] {ooBIY.Rows[0]};
                 }
             }
             // Only the first matching row is used. Extra matches for the same path are ignored.
-            if (ooBIY != null && EAyJs != null && EAyJs.Length > 0)
+            if (ooBIY != null && metadataRows != null && metadataRows.Length > 0)
             {
-                metadataRow = EAyJs[0];
+                metadataRow = metadataRows[0];
             }
             // With no name settings (gb is null), the folder keeps its original name.
             if (gb != null)
@@ -108,7 +108,7 @@ namespace DocumentImport {
                     case Pelvera.DocKIT.Controls.NameOptions.MetaData:
                         // No metadata row means the folder name cannot be mapped. ubryP marks the
                         // item so its row is written to the CSV file in the log step below.
-                        if (EAyJs != null && EAyJs.Length > 0)
+                        if (metadataRows != null && metadataRows.Length > 0)
                         {
                             mappedName = metadataRow[gb.MetadataSettings.FolderName].ToString();
                             ct = true;
@@ -509,9 +509,9 @@ namespace DocumentImport {
                             int dotIndex = fileName.LastIndexOf(Resources.ResourceStrings.bej());
                             extension = (dotIndex >= 0) ? fileName.Substring(dotIndex) : string.Empty;
                             fileName = (dotIndex >= 0) ? fileName.Substring(0, dotIndex) : fileName;
-                            if (ooBIY!=null && EAyJs!=null && EAyJs.Length > 0)
+                            if (ooBIY!=null && metadataRows!=null && metadataRows.Length > 0)
                             {
-                                metadataRow = EAyJs[0];
+                                metadataRow = metadataRows[0];
                             }
                             if (gb!=null)
                             {
@@ -521,7 +521,7 @@ namespace DocumentImport {
                                         mappedName = gb.MetadataSettings.FileName;
                                         break;
                                     case Pelvera.DocKIT.Controls.NameOptions.MetaData:
-                                        if (EAyJs!=null && EAyJs.Length > 0)
+                                        if (metadataRows!=null && metadataRows.Length > 0)
                                         {
                                             mappedName = metadataRow[gb.MetadataSettings.FileName].ToString();
                                             ct = true;
