@@ -206,7 +206,7 @@ namespace ListUpdaterEngine
             hr = DateTime.MinValue;
             hs = DateTime.Now;
             ht = DateTime.MinValue;
-            KUZEz = DateTime.Now;
+            itemCreatedDate = DateTime.Now;
             hu = DateTime.MinValue;
             hv = string.Empty;
             WEw05 = string.Empty;

@@ -747,7 +747,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void ReadItemProperties(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a listItem)
         {
-            this.KUZEz = System.DateTime.Now;
+            this.itemCreatedDate = System.DateTime.Now;
             this.dr = System.DateTime.MinValue;
             WEw05 = string.Empty;
             this.dt = string.Empty;
@@ -758,7 +758,7 @@ namespace ListUpdaterEngine
             {
                 if (listItem.__ncaf97de34d89f8a7e0b0c006())
                 {
-                    this.KUZEz = listItem.__n0fc594b1c5bd7c30c6eac959();
+                    this.itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
                     this.dr = listItem.__nd0fc033fe0615cbd05cb88c8();
                     this.ds = listItem.RpBinZ();
                     Rvpqe = listItem.__na9ab47c819acd40444456dc7();

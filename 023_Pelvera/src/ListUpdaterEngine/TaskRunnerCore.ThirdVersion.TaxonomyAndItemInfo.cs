@@ -548,7 +548,7 @@ namespace ListUpdaterEngine {
         /// value can be told apart.
         /// </summary>
         private void ij(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a source, bool useListItem) {
-            KUZEz = System.DateTime.Now;
+            itemCreatedDate = System.DateTime.Now;
             en = System.DateTime.MinValue;
             WEw05 = string.Empty;
             ep = string.Empty;
@@ -562,7 +562,7 @@ namespace ListUpdaterEngine {
                     // A null list item throws into the catch below, and the defaults set above
                     // stay in place.
                     if (listItem.__ncaf97de34d89f8a7e0b0c006()) {
-                        KUZEz = listItem.__n0fc594b1c5bd7c30c6eac959();
+                        itemCreatedDate = listItem.__n0fc594b1c5bd7c30c6eac959();
                         en = listItem.__nd0fc033fe0615cbd05cb88c8();
                         eo = listItem.BYp5WZ();
                         Rvpqe = listItem.__na9ab47c819acd40444456dc7();
@@ -571,7 +571,7 @@ namespace ListUpdaterEngine {
                         ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
                     }
                 } else if (source.__ncaf97de34d89f8a7e0b0c006()) {
-                    KUZEz = source.__n0fc594b1c5bd7c30c6eac959();
+                    itemCreatedDate = source.__n0fc594b1c5bd7c30c6eac959();
                     en = source.__nd0fc033fe0615cbd05cb88c8();
                     eo = source.RpBinZ();
                     Rvpqe = source.__na9ab47c819acd40444456dc7();

@@ -753,7 +753,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         pXiaR(folder);
                         var error = string.Empty;
-                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, Lg3ShZ, gu, listBaseType, listTemplateId, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                        nr(itemCreatedDate, gs, 0, gp, gt, y0wycZ, hc, ha, Lg3ShZ, gu, listBaseType, listTemplateId, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                         ns(folder);
                         MetadataRuleValidationResult result = nt(out error, hf, hk);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.FolderRuleSettings.ExportIfRuleSatisfied)

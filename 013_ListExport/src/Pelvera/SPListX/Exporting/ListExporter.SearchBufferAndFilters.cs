@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
             hg = string.Empty;
             WHr13Z = DateTime.Now;
             hh = DateTime.Now;
-            KUZEz = DateTime.Now;
+            itemCreatedDate = DateTime.Now;
             hi = DateTime.Now;
             hj = string.Empty;
             Lg3ShZ = string.Empty;
