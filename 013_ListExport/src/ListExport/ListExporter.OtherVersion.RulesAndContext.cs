@@ -321,13 +321,13 @@ namespace ListExport
                 // 1.
                 if ((FolderPath.StartsWith(ExportStrings.azk(), StringComparison.InvariantCultureIgnoreCase)) && (ExportSettings.FolderOptions.CreateTopLevelFolderForEmptyListItems || !ExportSettings.FileOptions.ExportPhysicalFile || ExportConfig.__n44743630dc4ac83e8f128480() != 1))
                 {
-                    // A directory is created, and MYron set, only when both packaging options are
+                    // A directory is created, and packageFolderCreated set, only when both packaging options are
                     // on, physical files are exported and the directory does not exist yet. This
                     // means an existing folder is never created twice.
                     if (ExportSettings.CompressionSettings.EnablePackaging && ExportSettings.CompressionSettings.EnableDocumentSetPackaging && !DirectoryHelper.vq(currentFolderPath) && ExportSettings.FileOptions.ExportPhysicalFile)
                     {
                         DirectoryHelper.lDpGfZ(currentFolderPath);
-                        MYron = true;
+                        packageFolderCreated = true;
                     }
                     if (ExportSettings.Metadata.CreateMetadataFile)
                     {

@@ -134,15 +134,15 @@ namespace Pelvera.SPListX.Exporting {
                             }
                             // Folders whose content type name starts with the bg.apd() prefix get
                             // the extra document-set handling: an optional package folder and a
-                            // metadata file. This is done before ExportFolder runs, because MYron
+                            // metadata file. This is done before ExportFolder runs, because packageFolderCreated
                             // tells ExportFolder which status text to report.
                             if (contentTypeName.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase)) {
                                 // The package folder is only made when both packaging switches are
-                                // on and the path is not there yet. MYron stays set until the
+                                // on and the path is not there yet. packageFolderCreated stays set until the
                                 // finally block in ExportFolder clears it.
                                 if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableDocumentSetPackaging && !a.l.dt(entry.Key)) {
                                     a.l.lDpGfZ(entry.Key);
-                                    MYron = true;
+                                    packageFolderCreated = true;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
                                     ob(entry.Value, listId, entry.Key);
@@ -233,7 +233,7 @@ namespace Pelvera.SPListX.Exporting {
                     pendingReport = true;
                     // folderCreated starts out as the packaging flag. A document set that was
                     // already packaged counts as created, even if the folder path exists.
-                    folderCreated = MYron;
+                    folderCreated = packageFolderCreated;
                     try {
                         try {
                             // The folder is only created when it is missing and umLokZ allows it.
@@ -267,7 +267,7 @@ namespace Pelvera.SPListX.Exporting {
                             if (folderCreated) {
                                 if (useItemStatus) {
                                     kx = bg.apx();
-                                } else if (MYron) {
+                                } else if (packageFolderCreated) {
                                     kx = bg.apy();
                                 } else {
                                     kx = bg.afp();
@@ -278,7 +278,7 @@ namespace Pelvera.SPListX.Exporting {
                                 kx = bg.apu();
                                 ku = folderPath;
                             } else {
-                                if (MYron) {
+                                if (packageFolderCreated) {
                                     kx = bg.apz();
                                 } else {
                                     kx = bg.apv();
@@ -315,7 +315,7 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         // The package flag is cleared here whatever happened, so it never carries
                         // over into the next folder.
-                        MYron = false;
+                        packageFolderCreated = false;
                     }
                 } else if (!hw.FolderOptions.CreateRootFolder) {
                     MB3y8Z = location.ug;

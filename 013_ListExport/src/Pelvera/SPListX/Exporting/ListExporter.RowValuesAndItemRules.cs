@@ -784,12 +784,12 @@ namespace Pelvera.SPListX.Exporting
                 {
                     if (hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || !hw.FileOptions.ExportPhysicalFile || currentList.__n44743630dc4ac83e8f128480() != 1)
                     {
-                        // The package folder is only created once. MYron records that it was
+                        // The package folder is only created once. packageFolderCreated records that it was
                         // created here.
                         if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableDocumentSetPackaging && !a.l.dt(folderPath) && hw.FileOptions.ExportPhysicalFile)
                         {
                             a.l.lDpGfZ(folderPath);
-                            MYron = true;
+                            packageFolderCreated = true;
                         }
                         if (hw.Metadata.CreateMetadataFile)
                         {

@@ -228,11 +228,11 @@ namespace Pelvera.SPListX.Exporting
                                     isFileExceptionOccurred = false;
                                     exceptionMessage = string.Empty;
                                     fileCreationReponse = true;
-                                    // Seeds the flag from MYron. It is then set true only when a
+                                    // Seeds the flag from packageFolderCreated. It is then set true only when a
                                     // new directory is actually created, so an existing directory
-                                    // leaves the MYron value in place. MYron is cleared in the
+                                    // leaves the packageFolderCreated value in place. packageFolderCreated is cleared in the
                                     // finally, which makes it apply to one item only.
-                                    isFileExceptionOccurred = MYron;
+                                    isFileExceptionOccurred = packageFolderCreated;
                                     try
                                     {
                                         // The counters and lDpGfZ run only for a directory that
@@ -278,7 +278,7 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                                 else if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(obj.GetType()))
                                                 {
-                                                    if (MYron)
+                                                    if (packageFolderCreated)
                                                     {
                                                         dt = be.aty();
                                                     }
@@ -308,7 +308,7 @@ namespace Pelvera.SPListX.Exporting
                                             }
                                             else
                                             {
-                                                if (MYron)
+                                                if (packageFolderCreated)
                                                 {
                                                     dt = be.atz();
                                                 }
@@ -355,9 +355,9 @@ namespace Pelvera.SPListX.Exporting
                                             }
                                         }
 
-                                        // Clears MYron whatever the outcome, so the next item does
+                                        // Clears packageFolderCreated whatever the outcome, so the next item does
                                         // not inherit it.
-                                        MYron = false;
+                                        packageFolderCreated = false;
                                     }
                                 }
                                 else if (!hc.FolderOptions.CreateRootFolder)
