@@ -198,7 +198,7 @@ namespace a
                                         result = false;
                                         bWxRE = 2;
                                         XdTeeZ = sourceItem.Title;
-                                        ZV65k = jw.Title;
+                                        targetName = jw.Title;
                                         ew = bo.chl();
                                         xmw2z = "";
 
@@ -281,7 +281,7 @@ namespace a
                                 bWxRE = 2;
                                 // jw is set just above only when the item exists, which the outer
                                 // condition already ensures.
-                                ZV65k = jw.Title;
+                                targetName = jw.Title;
                                 ew = bo.bva();
                                 xmw2z = "";
 
@@ -388,7 +388,7 @@ namespace a
                                         eu = "";
                                         bWxRE = -800;
                                         XdTeeZ = areaWeb.Title;
-                                        ZV65k = "";
+                                        targetName = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
                                             xmw2z = bo.bac();
@@ -423,7 +423,7 @@ namespace a
                                         eu = "";
                                         bWxRE = -800;
                                         XdTeeZ = subWeb.Title;
-                                        ZV65k = "";
+                                        targetName = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
                                             xmw2z = bo.bac();
@@ -477,7 +477,7 @@ namespace a
                                 eu = "";
                                 bWxRE = -800;
                                 XdTeeZ = subArea.AreaName;
-                                ZV65k = "";
+                                targetName = "";
                                 ew = bo.cha() + subArea.AreaName + bo.chb();
 
                                 oJu9V();
@@ -792,7 +792,7 @@ namespace a
                         {
                             nothingExported = false;
                             et = targetFolder.AbsoluteUrl;
-                            ZV65k = sourceFile.Name;
+                            targetName = sourceFile.Name;
                             ep = bo.cgy();
                             ew = bo.cdq();
                             bWxRE = 2;

@@ -174,7 +174,7 @@ namespace App.Migration
 
                 __n9571a7e38acef1757c493517.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.__n67ac09b0dd1dbc46bcbe3dee() + Strings.bme() + fileName);
 
-                ZV65k = fileName;
+                targetName = fileName;
 
                 // kn records that the target did not exist. In LastNVersions mode a rename is then
                 // done only once per item.
@@ -355,7 +355,7 @@ namespace App.Migration
                                 ed = Strings.cmk();
                                 bWxRE = 1;
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
-                                ZV65k = targetFile.RpBinZ();
+                                targetName = targetFile.RpBinZ();
                                 eb = SiteSettings.__na125081a0ea7a5c88b26f709();
                                 if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
                                 {
@@ -377,7 +377,7 @@ namespace App.Migration
                                 bWxRE = 1;
                                 ed = Strings.cml();
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
-                                ZV65k = targetFile.RpBinZ();
+                                targetName = targetFile.RpBinZ();
                                 eb = SiteSettings.__na125081a0ea7a5c88b26f709();
                                 if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
                                 {
@@ -643,12 +643,12 @@ namespace App.Migration
                         // cleared. Every queued operation is then reported again through oJu9V.
                         if (!string.IsNullOrEmpty(kc))
                         {
-                            ZV65k = targetFile.RpBinZ();
+                            targetName = targetFile.RpBinZ();
                             if ((object)documentFile != null)
                                 XdTeeZ = documentFile.RpBinZ();
 
                             PendingOperation pending =
-                                new PendingOperation(ea, XdTeeZ, ZV65k, eh, defaultApprovalState, eg, kc,
+                                new PendingOperation(ea, XdTeeZ, targetName, eh, defaultApprovalState, eg, kc,
                                 xmw2z, tZAXpZ);
                             Kw9uNZ.Add(pending);
                             kc = string.Empty;
@@ -658,7 +658,7 @@ namespace App.Migration
                         {
                             ea = operation.YL42p;
                             XdTeeZ = operation.dym;
-                            ZV65k = operation.FIvFQ;
+                            targetName = operation.FIvFQ;
                             eh = operation.dyn;
                             defaultApprovalState = operation.u1wCR;
                             eg = operation.fvsLKZ;
@@ -694,7 +694,7 @@ namespace App.Migration
                         && FieldMappingSource.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         PendingOperation pendingOperation =
-                            new PendingOperation(ea, XdTeeZ, ZV65k, eh, defaultApprovalState, eg, kc,
+                            new PendingOperation(ea, XdTeeZ, targetName, eh, defaultApprovalState, eg, kc,
                             xmw2z, tZAXpZ);
                         Kw9uNZ.Add(pendingOperation);
                         kc = string.Empty;
