@@ -135,7 +135,7 @@ namespace DocumentImport
 		/// </summary>
 		private void ResetCounters()
 		{
-			SYKVk = 0.0;
+			totalSize = 0.0;
 			fh = 0.0;
 			fL1G9 = 0.0;
 			handledItemCount = 0;
@@ -146,7 +146,7 @@ namespace DocumentImport
 			fl = 0;
 			fm = 0;
 			overwrittenCount = 0;
-			HFGYp = 0;
+			failedCount = 0;
 			fo = ExportResult.Incomplete;
 
 			ResultRemarks = "";
@@ -552,7 +552,7 @@ namespace DocumentImport
 			qPBhn = DateTime.Now;
 			db = DateTime.Now;
 			gIw0WZ = DateTime.Now;
-			l1yHZ = DateTime.MinValue;
+			createdDateUtc = DateTime.MinValue;
 			dc = DateTime.MinValue;
 			dd = DateTime.MinValue;
 			de = DateTime.MinValue;
@@ -642,7 +642,7 @@ namespace DocumentImport
 		{
 			// The counters are cleared before the summary and state rows are saved, so the first
 			// saved snapshot of a run starts at zero.
-			MUwWw = 0;
+			taskErrorCount = 0;
 
 			ResetCounters();
 			UpsertSummaryRow();
@@ -699,12 +699,12 @@ namespace DocumentImport
 				// the table keeps a single summary row.
 				if (eq == null)
 				{
-                    eq = ep.Rows.Add(gn, MUwWw, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb);
+                    eq = ep.Rows.Add(gn, taskErrorCount, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb);
 				}
 				else
 				{
 					// The value order must match the column order defined in CreateLogTables.
-					eq.ItemArray = new object[] { gn, MUwWw, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb };
+					eq.ItemArray = new object[] { gn, taskErrorCount, go, metadataFileStatus, m5nbDZ, da4So, gp, TU2Eb };
 				}
 
 				ep.AcceptChanges();
@@ -736,13 +736,13 @@ namespace DocumentImport
 				{
 					// Seventeen values in the same order as the seventeen columns of trackTable. A
 					// mismatch fails the add and is logged below.
-					ZKG82Z = trackTable.Rows.Add(eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, handledItemCount, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo);
+					ZKG82Z = trackTable.Rows.Add(eu, XPmaEZ, currentPath, libraryName, totalSize, fh, handledItemCount, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo);
 					TBRI1Z = XPmaEZ;
 					et = libraryName;
 				}
 				else
 				{
-                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, SYKVk, fh, handledItemCount, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, HFGYp, fb,fo};
+                    ZKG82Z.ItemArray = new object[] { eu, XPmaEZ, currentPath, libraryName, totalSize, fh, handledItemCount, fi, fj, NNjy9, fk, fl, overwrittenCount, fm, failedCount, fb,fo};
 				}
 
 				trackTable.AcceptChanges();

@@ -240,7 +240,7 @@ namespace ListExport
         private string gu;
         private string gv;
         private bool hasDateTokens;
-        private int HFGYp;
+        private int failedCount;
         private string hh;
         private string hv;
         private FieldSpec inheritedPermissionColumn;
@@ -290,7 +290,7 @@ namespace ListExport
         private FieldSpec modifiedColumn;
         private DateTime modifiedDate;
         private string modifiedStatus;
-        private int MUwWw;
+        private int taskErrorCount;
         private string newVersionData;
         private List<string> noActiveDirectoryAccess;
         private int NoofSites_NoofitemsTotal;
@@ -621,13 +621,13 @@ namespace ListExport
 
         partial class FolderExportHandler
         {
-            private Guid NR0vx;
+            private Guid viewGuid;
             private __n9571a7e38acef1757c493517.ListNode ppyWz;
         }
 
         partial class FolderRequestPayload
         {
-            private Guid NR0vx;
+            private Guid viewGuid;
             private __n9571a7e38acef1757c493517.ListNode ppyWz;
         }
     }

@@ -644,10 +644,10 @@ namespace ListExport
                 // set no branch result, for example the unrecognised type handled just above.
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
                 {
-                    // A positive HFGYp takes the same status text as CouldntContinue even when the
-                    // result is Complete; when HFGYp is zero, ej being false means every object
+                    // A positive failedCount takes the same status text as CouldntContinue even when the
+                    // result is Complete; when failedCount is zero, ej being false means every object
                     // was left out by the list rule.
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                     {
                         du = StringTable.ReadStringAt16052Len168();
                     }
@@ -1000,7 +1000,7 @@ namespace ListExport
 
                 if (fe == ExportResult.Complete || fe == default(ExportResult))
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                     {
                         du = StringTable.ReadStringAt16052Len168();
                     }
@@ -1082,7 +1082,7 @@ namespace ListExport
                     {
                         blnComplete = false;
                         hv = JoinPath(hv, StringTable.ReadText222() + e.Message);
-                        MUwWw++;
+                        taskErrorCount++;
 
                         Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText223(), e.Message);
                     }
@@ -1090,7 +1090,7 @@ namespace ListExport
                     {
                         // The record, XML, summary and dataset files are written again only when
                         // closing MetadataFileWriter threw, so the error text appended to hv and the raised
-                        // MUwWw reach the saved files.
+                        // taskErrorCount reach the saved files.
                         if (blnComplete == false)
                         {
                             SaveListRecord(currentList);
@@ -1142,9 +1142,9 @@ namespace ListExport
                 Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadText039(), StringTable.ReadText224(), e.Message);
             }
             // A Complete result is downgraded to Incomplete when any close error was counted in
-            // MUwWw, including the error counted just above in this method, so this check must
+            // taskErrorCount, including the error counted just above in this method, so this check must
             // stay after both close blocks.
-            if (fe == ExportResult.Complete && MUwWw > 0)
+            if (fe == ExportResult.Complete && taskErrorCount > 0)
                 fe = ExportResult.Incomplete;
         }
         #endregion

@@ -198,7 +198,7 @@ namespace a
                                         result = false;
                                         ResultNumber = 2;
                                         objectName = sourceItem.Title;
-                                        ZV65k = jw.Title;
+                                        targetName = jw.Title;
                                         ew = bo.chl();
                                         ResultRemarks = "";
 
@@ -281,7 +281,7 @@ namespace a
                                 ResultNumber = 2;
                                 // jw is set just above only when the item exists, which the outer
                                 // condition already ensures.
-                                ZV65k = jw.Title;
+                                targetName = jw.Title;
                                 ew = bo.bva();
                                 ResultRemarks = "";
 
@@ -388,7 +388,7 @@ namespace a
                                         eu = "";
                                         ResultNumber = -800;
                                         objectName = areaWeb.Title;
-                                        ZV65k = "";
+                                        targetName = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
                                             ResultRemarks = bo.bac();
@@ -423,7 +423,7 @@ namespace a
                                         eu = "";
                                         ResultNumber = -800;
                                         objectName = subWeb.Title;
-                                        ZV65k = "";
+                                        targetName = "";
                                         ew = bo.azy();
                                         if (targetWeb.RequestManager.SharepointType == SharePointType.Online)
                                             ResultRemarks = bo.bac();
@@ -477,7 +477,7 @@ namespace a
                                 eu = "";
                                 ResultNumber = -800;
                                 objectName = subArea.AreaName;
-                                ZV65k = "";
+                                targetName = "";
                                 ew = bo.cha() + subArea.AreaName + bo.chb();
 
                                 oJu9V();
@@ -639,7 +639,7 @@ namespace a
 
                                                     fk++;
 
-                                                    SYKVk += gw;
+                                                    totalSize += gw;
 
                                                     // The metadata comes from the item's current
                                                     // properties merged with this version's properties.
@@ -650,7 +650,7 @@ namespace a
                                                     if (copied)
                                                     {
                                                         // fg adds up bytes actually copied, for the
-                                                        // statistics. SYKVk was already raised before the
+                                                        // statistics. totalSize was already raised before the
                                                         // copy, so it also counts attempts that failed.
                                                         fg += version.Size;
                                                         E0Sjd += (ulong)gw;
@@ -720,7 +720,7 @@ namespace a
                                         // have already gone, including this current one.
                                         if (czm && !gu && ti(versionCount))
                                         {
-                                            SYKVk += gw;
+                                            totalSize += gw;
                                             gv = true;
 
                                             GkkO9Z(currentList, sourceFile.ListItemProperties, sourceFile.Properties, true);
@@ -792,7 +792,7 @@ namespace a
                         {
                             nothingExported = false;
                             et = targetFolder.AbsoluteUrl;
-                            ZV65k = sourceFile.Name;
+                            targetName = sourceFile.Name;
                             ep = bo.cgy();
                             ew = bo.cdq();
                             ResultNumber = 2;
@@ -971,7 +971,7 @@ namespace a
 
                                                     fk++;
 
-                                                    SYKVk += gw;
+                                                    totalSize += gw;
 
                                                     // The item version's own properties are passed as
                                                     // both the item data and the version data.
@@ -1030,7 +1030,7 @@ namespace a
                                     {
                                         if (czm && !gu && ti(versionCount))
                                         {
-                                            SYKVk += gw;
+                                            totalSize += gw;
                                             gv = true;
 
                                             GkkO9Z(currentList, sourceItem.ListItemProperties, sourceItem.Properties, true);

@@ -24,21 +24,21 @@ namespace ListUpdaterEngine
 			// item are ignored.
 			array = AfjeB(e.__na125081a0ea7a5c88b26f709());
 			// Both branches pick the row the same way; only this branch also passes the row to
-			// R18Bs before kp runs.
+			// CopySourceRow before kp runs.
 			if (ZLQ3L == b.y.aec())
 			{
 				if (array != null && array.Length != 0)
 				{
 					hi = true;
 					it = array[0];
-					R18Bs(it);
+					CopySourceRow(it);
 				}
 				else if (ImportedMetadataTable != null)
 				{
 					hi = false;
 					ubryP = true;
 				}
-				kp(KUZEz, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, listTemplateId, listBaseType, true);
+				kp(itemCreatedDate, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, listTemplateId, listBaseType, true);
 			}
 			else
 			{
@@ -52,7 +52,7 @@ namespace ListUpdaterEngine
 					hi = false;
 					ubryP = true;
 				}
-				kp(KUZEz, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, listTemplateId, listBaseType, true);
+				kp(itemCreatedDate, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, listTemplateId, listBaseType, true);
 			}
 			kq(e);
 			// For a delete action none of the metadata is applied; only the row lookup, kp and kq

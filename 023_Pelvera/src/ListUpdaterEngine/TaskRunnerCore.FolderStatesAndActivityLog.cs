@@ -847,8 +847,8 @@ namespace ListUpdaterEngine
                     if (this.ResultNumber < 0 || this.ResultRemarks != string.Empty) // if an error has occured (other than informational update)
                     {
                         // this is a failed export - switch failed counter
-                        HFGYp++;
-                        this.MUwWw++;
+                        failedCount++;
+                        this.taskErrorCount++;
                         // Persist error log when it have error messages
                         this.WriteError();
                         // increment error counter for resumption control
@@ -856,7 +856,7 @@ namespace ListUpdaterEngine
                     }
                     // Status "1300" is reported through nk, then the error columns are cleared so
                     // the next record does not carry this row's errors.
-                    zU60U = UpdateResult.Incomplete;
+                    updateResult = UpdateResult.Incomplete;
                     jl = "1300";
                     this.nk();
                     jl = string.Empty;
@@ -957,7 +957,7 @@ namespace ListUpdaterEngine
         {
             // Resets all counters and clears the error columns at the start of a run; jm records
             // the start time, which is written in every log row.
-            this.SYKVk = 0;
+            this.totalSize = 0;
             this.jq = 0;
             handledItemCount = 0;
             WgTMFZ = 0;
@@ -968,15 +968,15 @@ namespace ListUpdaterEngine
             this.jw = 0;
             overwrittenCount = 0;
 
-            this.MUwWw = 0;
+            this.taskErrorCount = 0;
             this.kb = 0;
             // exception and error counters
             this.kc = 0;
             this.kd = 0;
 
             // Counting of failed files
-            this.HFGYp = 0;
-            zU60U = UpdateResult.Incomplete;
+            this.failedCount = 0;
+            updateResult = UpdateResult.Incomplete;
             
             // reset error log columns
             ResultRemarks = string.Empty;

@@ -128,7 +128,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -181,7 +181,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -250,7 +250,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -301,7 +301,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ano()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.fR0Fw(fieldName) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.IsNotNull(fieldName) });
 					}
 					else if (string.Equals(compareOperator, a.y.anp()))
 					{
@@ -367,7 +367,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(compareOperator, a.y.ano()))
 				{
-					condition = a.qrUBcZ.fR0Fw(fieldName);
+					condition = a.qrUBcZ.IsNotNull(fieldName);
 				}
 				else if (string.Equals(compareOperator, a.y.anp()))
 				{
@@ -479,9 +479,9 @@ namespace ListUpdaterEngine
 						rows = new DataRow[] { this.gl.Lookup.axl.Rows[0] };
 					}
 				}
-				else if (this.ZLQ3L == a.y.ώ() && this.rNk5c != null && this.rNk5c.Rows.Count > 0)
+				else if (this.ZLQ3L == a.y.ώ() && this._fileMetadataTable != null && this._fileMetadataTable.Rows.Count > 0)
 				{
-					rows = new DataRow[] { this.rNk5c.Rows[0] };
+					rows = new DataRow[] { this._fileMetadataTable.Rows[0] };
 				}
 			}
 			catch (Exception ex)
@@ -508,7 +508,7 @@ namespace ListUpdaterEngine
 			{
 				item.__nbcc0a91c7bd58cc4d081c7cc();
 			}
-			// In the um mode, the row is also passed to R18Bs before hq runs. The other two modes
+			// In the um mode, the row is also passed to CopySourceRow before hq runs. The other two modes
 			// only record the row.
 			if (this.ZLQ3L == a.y.um())
 			{
@@ -516,7 +516,7 @@ namespace ListUpdaterEngine
 				{
 					this.de = true;
 					this.en = rows[0];
-					this.R18Bs(this.en);
+					this.CopySourceRow(this.en);
 				}
 				this.hq(this.createdDate, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.FillRuleRow(item);

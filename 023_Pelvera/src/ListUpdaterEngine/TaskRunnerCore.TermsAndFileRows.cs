@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.bz(condition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -426,7 +426,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -496,7 +496,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -547,7 +547,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajc()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.fR0Fw(webUrl));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.IsNotNull(webUrl));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.ajd()))
 					{
@@ -614,7 +614,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(fileValueSourceType, b.y.ajc()))
 				{
-					result = a.qrUBcZ.fR0Fw(webUrl);
+					result = a.qrUBcZ.IsNotNull(webUrl);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.ajd()))
 				{
@@ -725,9 +725,9 @@ namespace ListUpdaterEngine
 				}
 				else if (ZLQ3L == b.y.Ћ())
 				{
-					if ((rNk5c != null) && (rNk5c.Rows.Count > 0))
+					if ((_fileMetadataTable != null) && (_fileMetadataTable.Rows.Count > 0))
 					{
-						rows = new DataRow[] { rNk5c.Rows[0] };
+						rows = new DataRow[] { _fileMetadataTable.Rows[0] };
 					}
 				}
 
@@ -763,8 +763,8 @@ namespace ListUpdaterEngine
 				{
 					hi = true;
 					it = rows[0];
-					// Only this mode passes the row to R18Bs before kp runs.
-					R18Bs(it);
+					// Only this mode passes the row to CopySourceRow before kp runs.
+					CopySourceRow(it);
 				}
 				kp(createdDate, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
 				FillRuleRow(spFile);

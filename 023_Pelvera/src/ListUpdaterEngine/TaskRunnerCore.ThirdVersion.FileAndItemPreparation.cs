@@ -36,7 +36,7 @@ namespace ListUpdaterEngine
                 }
             }
 
-            // Only this branch calls R18Bs with the matched row. The branch below records the row
+            // Only this branch calls CopySourceRow with the matched row. The branch below records the row
             // but skips that call.
             if (ZLQ3L == u.ua())
             {
@@ -44,7 +44,7 @@ namespace ListUpdaterEngine
                 {
                     eb = true;
                     fe = rows[0];
-                    R18Bs(fe);
+                    CopySourceRow(fe);
                 }
                 // Both branches pass the same arguments with a final false. Keep the two calls
                 // identical so that each mode sees the same state.
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
                 {
                     eb = true;
                     fe = rows[0];
-                    R18Bs(fe);
+                    CopySourceRow(fe);
                 }
                 lf(createdDate, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 FillRuleRow(item);
@@ -744,10 +744,10 @@ namespace ListUpdaterEngine
                 return false;
             }
 
-            // In this mode, an empty rNk5c table skips every action except Delete and
+            // In this mode, an empty _fileMetadataTable table skips every action except Delete and
             // DeleteAttachments, with status 20.
             if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
-                rNk5c != null && rNk5c.Rows.Count <= 0)
+                _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 ResultNumber = 20;
                 ha = u.adx();
@@ -926,7 +926,7 @@ namespace ListUpdaterEngine
             }
 
             if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
-                rNk5c != null && rNk5c.Rows.Count <= 0)
+                _fileMetadataTable != null && _fileMetadataTable.Rows.Count <= 0)
             {
                 ResultNumber = 20;
                 ha = u.adx();

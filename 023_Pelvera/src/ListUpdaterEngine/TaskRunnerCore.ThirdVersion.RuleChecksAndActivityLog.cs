@@ -598,8 +598,8 @@ namespace ListUpdaterEngine
                     // is written to both the progress file and the failure file.
                     if ((ResultNumber < 0) || (ResultRemarks != string.Empty))
                     {
-                        HFGYp++;
-                        MUwWw++;
+                        failedCount++;
+                        taskErrorCount++;
 
                         YvqDpZ();
 
@@ -609,7 +609,7 @@ namespace ListUpdaterEngine
                     }
 
                     // The state is reset so that the next item starts as Incomplete.
-                    zU60U = TaskRunnerCore.UpdateResult.Incomplete;
+                    updateResult = TaskRunnerCore.UpdateResult.Incomplete;
 
                     ha = u.ws();
                     lx();
@@ -705,7 +705,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void lr()
         {
-            SYKVk = 0d;
+            totalSize = 0d;
             hg = 0d;
             handledItemCount = 0;
             WgTMFZ = 0;
@@ -718,8 +718,8 @@ namespace ListUpdaterEngine
             hm = 0;
             hn = 0;
             ho = 0;
-            HFGYp = 0;
-            zU60U = TaskRunnerCore.UpdateResult.Incomplete;
+            failedCount = 0;
+            updateResult = TaskRunnerCore.UpdateResult.Incomplete;
             ResultRemarks = "";
             ha = "";
             // The start time of the item is taken from local time.

@@ -16,7 +16,7 @@ namespace App.Importing
         private Dictionary<CacheKey, string> aes;
         private Dictionary<DataColumn, CacheKey> aeo;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, jwPwW, aen, mflXy;
-        private List<CacheKey> aeg, systemMetadataFields, dIif0;
+        private List<CacheKey> aeg, systemMetadataFields, unmappedItems;
         private Dictionary<string, CacheKey> aep, aer;
         private Dictionary<CacheKey, StringCollection> aeq;
         private Dictionary<CacheKey, CacheKey> irKOQZ;

@@ -60,8 +60,8 @@ namespace Pelvera.SPListX.Exporting
                     // sLX8l before the track row is saved.
                     if (ResultNumber < 0 || ResultRemarks != string.Empty)
                     {
-                        HFGYp++;
-                        MUwWw++;
+                        failedCount++;
+                        taskErrorCount++;
                         LogWebRequest();
                         TrackExportOptions();
                         sLX8l();
@@ -238,7 +238,7 @@ namespace Pelvera.SPListX.Exporting
         {
             // This resets every per-list counter and text field so values from a previous list
             // never leak into the next track row.
-            SYKVk = 0;
+            totalSize = 0;
             lp = 0;
             lw = 0;
             handledItemCount = 0;
@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
             ma = 0;
             mc = 0;
             overwrittenCount = 0;
-            HFGYp = 0;
+            failedCount = 0;
             lf = "";
             OOkLy = 1;
             mh = ExportResult.Incomplete;
@@ -575,11 +575,11 @@ namespace Pelvera.SPListX.Exporting
                 // overwrite it in place.
                 if (kg == null)
                 {
-                    kg = kf.Rows.Add(MUwWw, ip, ir, ll, mg);
+                    kg = kf.Rows.Add(taskErrorCount, ip, ir, ll, mg);
                 }
                 else
                 {
-                    kg.ItemArray = new object[] { MUwWw, ip, ir, ll, mg };
+                    kg.ItemArray = new object[] { taskErrorCount, ip, ir, ll, mg };
                 }
                 kf.AcceptChanges();
 
@@ -612,15 +612,15 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The values are positional against the trackTable columns, so their order must
                     // follow CreateTrackDataSet.
-                    ZKG82Z = trackTable.Rows.Add(kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky);
+                    ZKG82Z = trackTable.Rows.Add(kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, totalSize,
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, failedCount, kx, ResultRemarks, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
-                    ZKG82Z.ItemArray = new object[] { kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, ResultRemarks, mh, ky};
+                    ZKG82Z.ItemArray = new object[] { kq, LoggedObjectPath.ToLower(), ku, tempSite, writtenFileName, li, totalSize,
+                        lp, handledItemCount, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, failedCount, kx, ResultRemarks, mh, ky};
                 }
                 trackTable.AcceptChanges();
                 ke.AcceptChanges();

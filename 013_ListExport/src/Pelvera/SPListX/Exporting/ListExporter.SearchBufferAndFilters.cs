@@ -56,8 +56,8 @@ namespace Pelvera.SPListX.Exporting
                     // exactly; adding or moving a field here without changing the table schema
                     // makes Rows.Add throw, and the catch below would hide it.
                     ZKG82Z = trackTable.Rows.Add(new object[]{dv, LoggedObjectPath.ToLower(), dz,
-                        stringFieldValue, writtenFileName, en, SYKVk, eu, handledItemCount, ez, fa, fb, fc, fd,
-                        NNjy9, fe, ff, overwrittenCount, fh,HFGYp,ec,ResultRemarks,fl,ed});
+                        stringFieldValue, writtenFileName, en, totalSize, eu, handledItemCount, ez, fa, fb, fc, fd,
+                        NNjy9, fe, ff, overwrittenCount, fh,failedCount,ec,ResultRemarks,fl,ed});
                     // Remembering the key makes the next call with the same key update this row
                     // instead of adding another.
                     TBRI1Z = stringFieldValue;
@@ -69,8 +69,8 @@ namespace Pelvera.SPListX.Exporting
                     // in this array must stay in the same order as the ones used by Rows.Add
                     // above.
                     ZKG82Z.ItemArray = new object[]{dv, LoggedObjectPath.ToLower(), dz,
-                    stringFieldValue, writtenFileName, en, SYKVk, eu, handledItemCount, ez, fa, fb,
-                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,HFGYp,ec,ResultRemarks,fl,ed};
+                    stringFieldValue, writtenFileName, en, totalSize, eu, handledItemCount, ez, fa, fb,
+                    fc, fd, NNjy9, fe, ff, overwrittenCount,fh,failedCount,ec,ResultRemarks,fl,ed};
                 }
                 // Accepting changes on both the table and its data set before writing means the
                 // XML holds only current values, with no row-state or before-image entries.
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
             hg = string.Empty;
             WHr13Z = DateTime.Now;
             hh = DateTime.Now;
-            KUZEz = DateTime.Now;
+            itemCreatedDate = DateTime.Now;
             hi = DateTime.Now;
             hj = string.Empty;
             modifiedByAccount = string.Empty;
@@ -259,12 +259,12 @@ namespace Pelvera.SPListX.Exporting
         {
         }
         /// <summary>
-        /// First preparation step of an export run. The per-item counter MUwWw is reset before the
+        /// First preparation step of an export run. The per-item counter taskErrorCount is reset before the
         /// first tracking row is written.
         /// </summary>
         internal override bool __n92d49c1e3ff8a0b7422cdc8d()
         {
-            MUwWw = 0;
+            taskErrorCount = 0;
 
             iw();
             ja();

@@ -347,11 +347,11 @@ namespace Pelvera.SPListX.Exporting
                 }
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                 // An unset result (zero) is treated like Complete here, so a run where no object
-                // type branch assigned a result still gets a final status chosen from HFGYp and
+                // type branch assigned a result still gets a final status chosen from failedCount and
                 // lm.
                 if (mh == ExportResult.Complete || mh == 0)
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                         kx = bg.aep();
                     else if (lm == false)
                         kx = bg.bal();
@@ -599,7 +599,7 @@ namespace Pelvera.SPListX.Exporting
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                 if (mh == ExportResult.Complete || mh == 0)
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                         kx = bg.aep();
                     else if (lm == false)
                         kx = bg.bal();
@@ -661,7 +661,7 @@ namespace Pelvera.SPListX.Exporting
                         isClosed = false;
                         iq = ou(iq, bg.bae() + ex.Message);
                         // Each close failure is counted, which later downgrades a Complete result.
-                        MUwWw++;
+                        taskErrorCount++;
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
                     }
                     finally
@@ -708,8 +708,8 @@ namespace Pelvera.SPListX.Exporting
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), ex.Message);
             }
             // A run that otherwise completed is downgraded to Incomplete when any error was
-            // counted in MUwWw, such as a failed close here or a failed batch file load.
-            if (mh == ExportResult.Complete && MUwWw > 0)
+            // counted in taskErrorCount, such as a failed close here or a failed batch file load.
+            if (mh == ExportResult.Complete && taskErrorCount > 0)
                 mh = ExportResult.Incomplete;
         }
         /// <summary>
@@ -904,7 +904,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                MUwWw++;
+                taskErrorCount++;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azy(), ex.Message);
                 // A missing file gets a fixed message. Otherwise the exception text itself is
                 // shown.

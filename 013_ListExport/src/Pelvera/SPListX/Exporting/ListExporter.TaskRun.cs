@@ -284,7 +284,7 @@ namespace Pelvera.SPListX.Exporting
                 // earlier processing. It then gets the same status text as Complete.
                 if (fl == ExportResult.Complete || fl == ExportResult.Incomplete)
                 {
-                    if (HFGYp > 0)
+                    if (failedCount > 0)
                         ec = b.ar.ahq();
                     else if (!er)
                         ec = b.ar.ahr();
@@ -358,7 +358,7 @@ namespace Pelvera.SPListX.Exporting
                     catch (Exception ex)
                     {
                         gl = jr(gl, b.ar.ahf() + ex.Message);
-                        MUwWw++;
+                        taskErrorCount++;
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
                     }
                     finally
@@ -414,9 +414,9 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            // A run that reached Complete but logged errors (MUwWw above zero) is reported as
+            // A run that reached Complete but logged errors (taskErrorCount above zero) is reported as
             // Incomplete.
-            if (fl == ExportResult.Complete && MUwWw > 0) fl = ExportResult.Incomplete;
+            if (fl == ExportResult.Complete && taskErrorCount > 0) fl = ExportResult.Incomplete;
         }
 
         /// <summary>
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Opens the batch spreadsheet through ExportItems and returns true only on success. Every
         /// failure path leaves its reason in gk. A thrown exception also increments the error count
-        /// MUwWw.
+        /// taskErrorCount.
         /// </summary>
         private bool CreateSpreadsheet()
         {
@@ -605,7 +605,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                MUwWw++;
+                taskErrorCount++;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
                 // When the batch file is absent, gk gets the fixed agz text instead of the
                 // exception message.
@@ -813,7 +813,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
                                 MetadataFileWriter.azn = 1;
-                                OpPMz = 1;
+                                resumeRowNumber = 1;
                                 ke(eListManager);
                                 string metadataFileTitle = null;
                                 em = MetadataFileWriter.FileName;
