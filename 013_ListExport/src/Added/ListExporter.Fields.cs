@@ -275,7 +275,7 @@ namespace ListExport
         private string locationUrl;
         private bool logFileRow;
         private string writtenFileName;
-        private List<string> M4gJ8;
+        private List<string> metadataFileNames;
         private string MB3y8Z;
         private bool metadataEnabled;
         private StringBuilder metadataErrors;

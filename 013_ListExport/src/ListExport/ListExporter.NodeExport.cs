@@ -255,7 +255,7 @@ namespace ListExport
                             {
                                 writtenFileName = "";
                                 ef = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
-                                M4gJ8 = new List<string>();
+                                metadataFileNames = new List<string>();
 
                                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 ||
                                   ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
@@ -1064,7 +1064,7 @@ namespace ListExport
                     {
                         writtenFileName = "";
                         ef = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
-                        M4gJ8 = new List<string>();
+                        metadataFileNames = new List<string>();
 
                         // The three view-tracking fields are reset before MetadataFileWriter is closed, so
                         // they are cleared even when Close throws.

@@ -627,7 +627,7 @@ namespace ListExport
                             {
                                 writtenFileName = "";
                                 ViewList = new System.Collections.Generic.List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
-                                M4gJ8 = new System.Collections.Generic.List<string>();
+                                metadataFileNames = new System.Collections.Generic.List<string>();
                                 // appendCustomCamlQuery is changed inside this loop, so the result
                                 // for later lists depends on earlier ones. Once a list with
                                 // template 101 sets it, later lists skip both branches.

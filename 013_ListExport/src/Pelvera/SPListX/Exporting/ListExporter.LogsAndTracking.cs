@@ -263,7 +263,7 @@ namespace Pelvera.SPListX.Exporting
             OOkLy = 1;
             writtenFileName = "";
             li = new List<ListViewInformation>();
-            M4gJ8 = new List<string>();
+            metadataFileNames = new List<string>();
             // la is the start time written at the front of each log line for this list.
             la = DateTime.Now;
             lc = "";

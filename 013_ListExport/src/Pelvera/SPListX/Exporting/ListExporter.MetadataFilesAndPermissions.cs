@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
                                                 li.Add(listViewInformation);
                                             }
                                         }
-                                        M4gJ8.Add(MetadataFileWriter.FileName);
+                                        metadataFileNames.Add(MetadataFileWriter.FileName);
                                         lu++;
                                         iq = kn;
                                         // Permissions are written only when the connection reports

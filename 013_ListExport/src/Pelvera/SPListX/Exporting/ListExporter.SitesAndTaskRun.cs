@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 writtenFileName = string.Empty;
                                 li = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
-                                M4gJ8 = new List<string>();
+                                metadataFileNames = new List<string>();
                                 // Runs only when metadata rules exist but the matching filter
                                 // query string is still empty.
                                 if ((hw.ItemRuleSettings.ItemFilterQuery == string.Empty && hw.ItemMetadataRules.Count > 0)
@@ -645,7 +645,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         writtenFileName = "";
                         li = new List<ListViewInformation>();
-                        M4gJ8 = new List<string>();
+                        metadataFileNames = new List<string>();
                         MetadataFileWriter.Close();
                         MetadataFileWriter = null;
                         jk = null;

@@ -341,7 +341,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         writtenFileName = "";
                         en = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
-                        M4gJ8 = new List<string>();
+                        metadataFileNames = new List<string>();
                         MetadataFileWriter.Close();
                         MetadataFileWriter = null;
 
@@ -666,7 +666,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Builds the field map gb for the given view, or for the whole list when ViewId is empty.
         /// When metadata output is enabled, it then opens the metadata writer MetadataFileWriter and records
-        /// the file in en and M4gJ8.
+        /// the file in en and metadataFileNames.
         /// </summary>
         private void LogMetadata(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 eListManager, System.Guid ViewId)
         {
@@ -849,7 +849,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 en.Add(listViewInformation);
                             }
-                            M4gJ8.Add(MetadataFileWriter.FileName);
+                            metadataFileNames.Add(MetadataFileWriter.FileName);
                             ez++;
                             // gl is reset to ds once a metadata file has been set up.
                             gl = ds;
