@@ -181,7 +181,7 @@ namespace Pelvera.SPListX.Exporting
             en = new List<ListViewInformation>();
             MB3y8Z = b.ar.aab();
             eq = b.ar.ajz();
-            zeTZ8 = 1;
+            searchStartRow = 1;
             fo = true;
             UnXh8 = string.Empty;
             fw = string.Empty;
@@ -685,9 +685,9 @@ namespace Pelvera.SPListX.Exporting
                                         ga.Columns.Add(b.ar.aiy(), System.Type.GetType(b.ar.Ί()));
                                         ga.Columns.Add(b.ar.aiz(), System.Type.GetType(b.ar.Ί()));
                                         fj = fz.SearchRuleSettings.RowLimit;
-                                        // zeTZ8 is the 1-based start row of the page to fetch and
+                                        // searchStartRow is the 1-based start row of the page to fetch and
                                         // fj the page size.
-                                        lz(zeTZ8, fj);
+                                        lz(searchStartRow, fj);
 
                                         // A query with no hits is recorded as complete with status
                                         // 1. ec holds the tracking text while the row is saved,
@@ -715,9 +715,9 @@ namespace Pelvera.SPListX.Exporting
 
                                             kn(LoggedObjectPath, dz, 0, 0, 0, 0);
                                         }
-                                        else if (!string.IsNullOrEmpty(QxJ9h))
+                                        else if (!string.IsNullOrEmpty(searchErrorMessage))
                                         {
-                                            ec = QxJ9h;
+                                            ec = searchErrorMessage;
                                             ResultNumber = -800;
                                             ja();
                                             SaveTrackingRow();
@@ -744,8 +744,8 @@ namespace Pelvera.SPListX.Exporting
                                                     // example, a RowLimit of 50 gives pages starting at
                                                     // rows 51, 101 and so on. Convert.ToInt16 throws for
                                                     // a limit above 32767, which the outer catch logs.
-                                                    zeTZ8 = ((i * Convert.ToInt16(fz.SearchRuleSettings.RowLimit)) + 1);
-                                                    lz(zeTZ8, fj);
+                                                    searchStartRow = ((i * Convert.ToInt16(fz.SearchRuleSettings.RowLimit)) + 1);
+                                                    lz(searchStartRow, fj);
                                                 }
 
                                                 DispatchBufferedSearchResults();
@@ -755,8 +755,8 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             for (int i = 1; i < fi && azy; i++)
                                             {
-                                                zeTZ8 = ((i * Convert.ToInt16(fz.SearchRuleSettings.RowLimit)) + 1);
-                                                lz(zeTZ8, fj);
+                                                searchStartRow = ((i * Convert.ToInt16(fz.SearchRuleSettings.RowLimit)) + 1);
+                                                lz(searchStartRow, fj);
                                             }
                                         }
                                     }
@@ -799,7 +799,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    ec = QxJ9h;
+                                    ec = searchErrorMessage;
                                     eo = b.ar.acw();
                                     ResultNumber = -801;
                                     it();
