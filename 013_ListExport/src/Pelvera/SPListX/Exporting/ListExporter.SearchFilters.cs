@@ -440,7 +440,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                this.QxJ9h = ju.ServiceErrorMessage;
+                                this.searchErrorMessage = ju.ServiceErrorMessage;
                             }
                         }
                     }
@@ -459,7 +459,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 this.ResultRemarks = ex.Message;
                 this.ResultNumber = -500;
-                this.QxJ9h = bg.anw();
+                this.searchErrorMessage = bg.anw();
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                     bg.ama(), bg.ant(), ex.Message);
             }
@@ -486,7 +486,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n03907e2e682faa1a98fe681b(
                             rule, this.js,
-                            this.scopeDisplayGroups, ref this.QxJ9h, hw.SearchRuleSettings.PropertyCollection));
+                            this.scopeDisplayGroups, ref this.searchErrorMessage, hw.SearchRuleSettings.PropertyCollection));
                     }
                     else if (serviceType == SearchServiceType.STSADM)
                     {
@@ -496,7 +496,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.JGBmp(
                             rule, this.js,
-                            this.scopeDisplayGroups, ref this.QxJ9h, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
+                            this.scopeDisplayGroups, ref this.searchErrorMessage, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                     }
                 }
                 else
@@ -504,7 +504,7 @@ namespace Pelvera.SPListX.Exporting
                     rule.WebUrl = webUrl;
                     this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n618e39e3415f0a516f85d333(
                         rule, this.js,
-                        this.scopeDisplayGroups, ref this.QxJ9h, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
+                        this.scopeDisplayGroups, ref this.searchErrorMessage, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                 }
             }
             catch (Exception ex)
@@ -701,14 +701,14 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else
                                 {
-                                    this.QxJ9h = bg.amq();
+                                    this.searchErrorMessage = bg.amq();
                                 }
                                 break;
                             }
                         }
                         if (!matchFound)
                         {
-                            this.QxJ9h = bg.amu() + filterRule.subRules.DisplayName + bg.ams();
+                            this.searchErrorMessage = bg.amu() + filterRule.subRules.DisplayName + bg.ams();
                         }
 
                     }
