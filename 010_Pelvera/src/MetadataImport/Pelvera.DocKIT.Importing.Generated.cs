@@ -199,7 +199,7 @@ namespace MetadataImport
 				// Accepting changes right after Read marks the loaded rows as unchanged, so they
 				// don't count as pending edits.
 				GUYpNZ().AcceptChanges();
-				EAkKk();
+				ReadTaskDetails();
 			}
 
 			if(!Settings.IsEnabled)
@@ -232,7 +232,7 @@ namespace MetadataImport
 			{
 				Read();
 				GUYpNZ().AcceptChanges();
-				EAkKk();
+				ReadTaskDetails();
 			}
 
 			if(!Settings.IsEnabled)

@@ -58,7 +58,7 @@ namespace ExportContracts
         }
 
         /// <summary>Takes the task type and source task from the settings just read.</summary>
-        protected void EAkKk()
+        protected void ReadTaskDetails()
         {
             RetrieveTaskDetailsFromDataSet();
         }

@@ -23,7 +23,7 @@ namespace MetadataImport
             TaskSettingsPath = settingsPath;
         }
 
-        /// <summary>Takes the task type and source task from the settings just read (EAkKk).</summary>
+        /// <summary>Takes the task type and source task from the settings just read (ReadTaskDetails).</summary>
         protected void EraseObsoleteAttributes()
         {
             RetrieveTaskDetailsFromDataSet();

@@ -365,7 +365,7 @@ namespace App.Models
             {
                 Read();
                 base.GUYpNZ().AcceptChanges();
-                base.EAkKk();
+                base.ReadTaskDetails();
             }
             if (!SourceSettings.ShouldOverwrite)
             {
@@ -410,7 +410,7 @@ namespace App.Models
             {
                 Read();
                 base.GUYpNZ().AcceptChanges();
-                base.EAkKk();
+                base.ReadTaskDetails();
             }
             if (!SourceSettings.ShouldOverwrite)
             {

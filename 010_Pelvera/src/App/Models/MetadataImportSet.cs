@@ -164,7 +164,7 @@ namespace App.Models
 			{
 				this.Read();
 				base.GUYpNZ().AcceptChanges();
-				base.EAkKk();
+				base.ReadTaskDetails();
 			}
 			if (!this.ConnectionTable.IsMetadataOverwriteEnabled)
 			{
@@ -202,7 +202,7 @@ namespace App.Models
 			{
 				this.Read();
 				base.GUYpNZ().AcceptChanges();
-				base.EAkKk();
+				base.ReadTaskDetails();
 			}
 			if (!this.ConnectionTable.IsMetadataOverwriteEnabled)
 			{
