@@ -169,7 +169,7 @@ namespace ListUpdaterEngine
             NcQwL = string.Empty;
             gb = string.Empty;
             gc = string.Empty;
-            i1asq = new List<wWY9R>();
+            dateRules = new List<DateRule>();
             gd = string.Empty;
             Eq3w6 = new DataTable();
             F0Iah = new DataTable();

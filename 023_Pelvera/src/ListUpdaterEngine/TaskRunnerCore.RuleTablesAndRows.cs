@@ -150,11 +150,11 @@ namespace ListUpdaterEngine
                                 // against: true for the asq column and false for the asr column.
                                 // ko uses the flag to pick the placeholder text to replace for
                                 // each item.
-                                i1asq.Add(new wWY9R(sub_rules.Value, true));
+                                dateRules.Add(new DateRule(sub_rules.Value, true));
                             }
                             else if (sub_rules.InternalName == b.y.asr())
                             {
-                                i1asq.Add(new wWY9R(sub_rules.Value, false));
+                                dateRules.Add(new DateRule(sub_rules.Value, false));
                             }
 
                             // The InternalRule is written back to the rule object, so on later
@@ -563,7 +563,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Replaces the date placeholders recorded in i1asq with the current item's values. It
+        /// Replaces the date placeholders recorded in dateRules with the current item's values. It
         /// works on a copy, so ga stays a reusable template.
         /// </summary>
         private void ko()
@@ -574,7 +574,7 @@ namespace ListUpdaterEngine
                 tempInternalrule = ga;
                 // Each entry has its own try block, so one missing or bad field does not stop the
                 // other replacements.
-                foreach (wWY9R dTime in i1asq)
+                foreach (DateRule dTime in dateRules)
                 {
                     try
                     {

@@ -125,11 +125,11 @@ namespace ListUpdaterEngine
                             // true marks a created-date reference and false a modified-date
                             // reference. ApplyDateFilters reads this flag to pick which token to
                             // replace.
-                            this.i1asq.Add(new wWY9R(subRule.Value, true));
+                            this.dateRules.Add(new DateRule(subRule.Value, true));
                         }
                         else if (subRule.InternalName == u.yb())
                         {
-                            this.i1asq.Add(new wWY9R(subRule.Value, false));
+                            this.dateRules.Add(new DateRule(subRule.Value, false));
                         }
                         // The built expression is written back onto the rule object, so later
                         // passes see a filled InternalRule and take the first branch instead.
@@ -515,7 +515,7 @@ namespace ListUpdaterEngine
                 // against the original text.
                 expression = this.gg;
 
-                foreach (wWY9R dateRule in this.i1asq)
+                foreach (DateRule dateRule in this.dateRules)
                 {
                     // Each date rule has its own try, so one bad value does not stop the rest from
                     // being replaced.
