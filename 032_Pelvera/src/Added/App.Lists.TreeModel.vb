@@ -13,7 +13,7 @@ Namespace App.Lists
     Public Class FolderTreeNode
         Inherits SPTreeNode
 
-        Public k8AGo, jtp, jtq, jtr, jts, k1YwK, ReBTH As String
+        Public SiteCollectionUrl, jtp, jtq, jtr, jts, IconIndex, ReBTH As String
         Public Enabled As Boolean = True
         Private ReadOnly _values As List(Of String)
 

@@ -105,7 +105,7 @@ Public Class SiteExplorerControl
         ' add root
         Dim sptRoot As New ItemKey(tNode.ddh, tNode.Text, tNode.jtp, tNode.t8m7L)
         sptRoot.jtr = tNode.jtr
-        sptRoot.k1YwK = tNode.k1YwK
+        sptRoot.IconIndex = tNode.IconIndex
         sptRoot.jts = tNode.jts
         sptRoot.jtt = tNode.jtt
         sptRoot.qjACj = tNode.qjACj
@@ -115,7 +115,7 @@ Public Class SiteExplorerControl
         For Each node As ItemKey In tNode.Nodes
             Dim newNode As New ItemKey(node.ddh, node.Text, node.jtp, node.t8m7L)
             newNode.jtr = node.jtr
-            newNode.k1YwK = node.k1YwK
+            newNode.IconIndex = node.IconIndex
             newNode.jts = node.jts
             newNode.jtt = node.jtt
             newNode.qjACj = node.qjACj

@@ -272,7 +272,7 @@ Namespace App.Lists
             End Get
         End Property
 
-        Public Property PersonalSiteUrl As String
+        Public Property SiteCollectionUrl As String
             Get
                 Return _personalSiteUrl
             End Get
@@ -923,15 +923,15 @@ Namespace App.Lists
                                     processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.ddi & ResourceStrings.λ())
                                     If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
                                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
-                                        ' Here the pair takes AdminCenterUrl and k8AGo, as in
+                                        ' Here the pair takes AdminCenterUrl and SiteCollectionUrl, as in
                                         ' LoadNode, not the parent's ddi used for personal sites.
-                                        RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.k8AGo, True)
+                                        RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.SiteCollectionUrl, True)
                                         adminAdded = True
                                     End If
                                     LoadFolderContent(node, False)
                                     If adminAdded Then
                                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.ddi & ResourceStrings.λ())
-                                        RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.k8AGo, False)
+                                        RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.SiteCollectionUrl, False)
                                     End If
                                 Catch ex As Exception
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fng(), ResourceStrings.fnh(), ex.Message)
@@ -1008,11 +1008,11 @@ Namespace App.Lists
                                 ' the same pairing.
                                 If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
                                     adminAdded = True
-                                    RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.k8AGo, True)
+                                    RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.SiteCollectionUrl, True)
                                 End If
                                 LoadFolderContent(node, False)
                                 If adminAdded Then
-                                    RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.k8AGo, False)
+                                    RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.SiteCollectionUrl, False)
                                 End If
                             Else
                                 LoadFolderContent(node, False)
@@ -1505,7 +1505,7 @@ Namespace App.Lists
                     _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmj() & _siteUrl & ResourceStrings.λ(), CInt(_processed / pagingResult.iyh * 100))
                     _newNode = New FolderTreeNode(SPTreeNodeType.OneDrivePersonalSites, CStr(IIf(_tree.ShowTitles, _name, _displayTitle)), _siteUrl, CType(Nothing, List(Of String)))
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
-                    _newNode.k8AGo = _siteUrl
+                    _newNode.SiteCollectionUrl = _siteUrl
                     _newNode.ToolTipText = ResourceStrings.fhb() & _siteUrl & ResourceStrings.fmk() & _name & ResourceStrings.fml() & _displayTitle & ResourceStrings.fmm() & _location
                     _newNode.QX183(SPTreeNodeType.OneDrivePersonalSites)
                     _newNode.ReBTH = _storageSize
@@ -1535,9 +1535,9 @@ Namespace App.Lists
                 End Get
             End Property
 
-            Public ReadOnly Property PersonalSiteUrl As String
+            Public ReadOnly Property SiteCollectionUrl As String
                 Get
-                    Return _tree.PersonalSiteUrl
+                    Return _tree.SiteCollectionUrl
                 End Get
             End Property
 
@@ -1816,14 +1816,14 @@ Namespace App.Lists
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.flk()) And Not fileResult.Value.StartsWith(ResourceStrings.fll()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.Library, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
-                            resultNode.k1YwK = CStr(iconIndex)
+                            resultNode.IconIndex = CStr(iconIndex)
                             resultNode.jts = CStr(baseType)
                             resultNode.QX183(iconIndex, -1)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.fll()) Or fileResult.Value.StartsWith(ResourceStrings.flm()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.File, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
-                            resultNode.k1YwK = CStr(iconIndex)
+                            resultNode.IconIndex = CStr(iconIndex)
                             resultNode.jts = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
                                 resultNode.jtr = fileResult.Tag
@@ -1832,7 +1832,7 @@ Namespace App.Lists
                         Else
                             resultNode = New FolderTreeNode(SPTreeNodeType.ExternalFile, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
-                            resultNode.k1YwK = CStr(iconIndex)
+                            resultNode.IconIndex = CStr(iconIndex)
                             resultNode.jts = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
                                 resultNode.jtr = fileResult.Tag
