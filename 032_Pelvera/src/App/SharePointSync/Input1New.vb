@@ -97,7 +97,7 @@ Namespace App.SharePointSync
 
 		ReadOnly Property TenantUrl As String
 
-		ReadOnly Property PersonalSiteUrl As String
+		ReadOnly Property SiteCollectionUrl As String
 
 	End Interface
 
