@@ -27,8 +27,8 @@ Public Class TaskFolderService
             Dim taskFilePath As String
             Dim ldefaultLookupTemplate As String
             ldefaultLookupTemplate = Strings2.hxd()
-            profileStorePath = AccountSettingsStore.MZdp3() & Strings2.dqh() & sourceTaskName
-            taskFilePath = AccountSettingsStore.MZdp3() & Strings2.dqh() & destinationTaskName
+            profileStorePath = AccountSettingsStore.GetRootPath() & Strings2.dqh() & sourceTaskName
+            taskFilePath = AccountSettingsStore.GetRootPath() & Strings2.dqh() & destinationTaskName
             ' Settings are loaded under the source name. They are saved only after SetTaskName has been
             ' given the destination name.
             ltaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(sourceTaskName, ldefaultLookupTemplate)
@@ -89,7 +89,7 @@ Public Class TaskFolderService
       Return True
    End Function
    ''' <summary>
-   ''' Scans every task folder under MZdp3 for a task whose ItemOptions.ReferenceTemplateName equals
+   ''' Scans every task folder under GetRootPath for a task whose ItemOptions.ReferenceTemplateName equals
    ''' taskName, ignoring case. It stops at the first match.
    ''' </summary>
    Public Function HasReferenceTemplate(taskName As String) As Boolean
@@ -101,10 +101,10 @@ Public Class TaskFolderService
 
       Try
 
-         If Directory.Exists(AccountSettingsStore.MZdp3()) Then
+         If Directory.Exists(AccountSettingsStore.GetRootPath()) Then
 
             Dim profilestoreArray As String()
-            profilestoreArray = Directory.GetDirectories(AccountSettingsStore.MZdp3())
+            profilestoreArray = Directory.GetDirectories(AccountSettingsStore.GetRootPath())
             For Each filePath As String In profilestoreArray
 
                ' The folder name is the text after the last dqh separator, and it is used as the
@@ -170,9 +170,9 @@ Public Class TaskFolderService
       Try
 
 
-         If Directory.Exists(AccountSettingsStore.MZdp3()) Then
+         If Directory.Exists(AccountSettingsStore.GetRootPath()) Then
             Dim profilestoreArray As String()
-            profilestoreArray = Directory.GetDirectories(AccountSettingsStore.MZdp3())
+            profilestoreArray = Directory.GetDirectories(AccountSettingsStore.GetRootPath())
 
             For Each filePath As String In profilestoreArray
 
@@ -236,9 +236,9 @@ Public Class TaskFolderService
       Try
 
 
-         If Directory.Exists(AccountSettingsStore.MZdp3()) Then
+         If Directory.Exists(AccountSettingsStore.GetRootPath()) Then
             Dim profilestoreArray As String()
-            profilestoreArray = Directory.GetDirectories(AccountSettingsStore.MZdp3())
+            profilestoreArray = Directory.GetDirectories(AccountSettingsStore.GetRootPath())
 
             For Each filePath As String In profilestoreArray
 

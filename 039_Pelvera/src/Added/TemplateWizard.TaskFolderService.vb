@@ -1,6 +1,6 @@
 ' What ActivityLogExport.TaskFolderService (the mapping templates window's task service: copy a task, the tasks that use
 ' a template) names and no file holds. Its other version, ActivityLogReports/TaskOperations.vb, names the members:
-' MZdp3 = CredentialHelper.GetRootPath (the tasks folder), GUYpNZ = GetConnection; ITaskFolderBase stands where that
+' GetRootPath = CredentialHelper.GetRootPath (the tasks folder), GUYpNZ = GetConnection; ITaskFolderBase stands where that
 ' version inherits TaskOperationsBase, and neither version calls a member of it.
 Imports Pelvera.XPlica
 
@@ -17,7 +17,7 @@ Namespace AppHost
     Partial Public NotInheritable Class AccountSettingsStore
 
         ''' <summary>GetRootPath: the folder that holds a folder per task.</summary>
-        Public Shared Function MZdp3() As String
+        Public Shared Function GetRootPath() As String
             Return TaskManagerBase.TasksFolderPath
         End Function
 
