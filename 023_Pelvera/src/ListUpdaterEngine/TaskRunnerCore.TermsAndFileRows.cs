@@ -27,7 +27,7 @@ namespace ListUpdaterEngine
 
 			if (spWeb != null)
 			{
-				if (spWeb.CZrFY())
+				if (spWeb.AllowsFillIn())
 				{
 					// Empty segments are dropped, so doubled or trailing separators do not produce
 					// blank term names.
@@ -36,7 +36,7 @@ namespace ListUpdaterEngine
 					string currentPath = string.Empty;
 					// This is both the root that each prefix is searched under and the parent used
 					// if the very first segment is missing.
-					string termGuid = spWeb.KQ05a();
+					string termGuid = spWeb.GetRootTermId();
 					bool canContinue = true;//Condition to break the loop
 					bool hasInvalidChars = false;
 					int lcid = spWeb.GetList().__nc42249396cb3145d78cca72c();
@@ -78,9 +78,9 @@ namespace ListUpdaterEngine
 							{
 								break;
 							}
-							// The prefix is searched under the root from KQ05a(). lz builds the
+							// The prefix is searched under the root from GetRootTermId(). lz builds the
 							// same prefix without a root.
-							currentPath = spWeb.KQ05a() + b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
+							currentPath = spWeb.GetRootTermId() + b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
 							Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails existingTerm = FindTerm(spWeb, currentPath, lcid);
 							if (existingTerm == null)
 							{
@@ -143,7 +143,7 @@ namespace ListUpdaterEngine
 			string errorMessage = string.Empty;
 			if (spWeb != null)
 			{
-				if (spWeb.CZrFY())
+				if (spWeb.AllowsFillIn())
 				{
 					string[] pathParts = lookuColumnValue.Split(new string[] { b.y.ajn() }, StringSplitOptions.RemoveEmptyEntries);
 					string remainingPath = string.Empty;

@@ -30,7 +30,7 @@ namespace ListUpdaterEngine {
                         error = string.Concat(u.apm(), field.GetDisplayName(), u.ajk());
                     } else if (fs != null && fs.axc) {
                         Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = FindTerm(field, trimmed, lcid);
-                        if (term == null && field.CZrFY()) {
+                        if (term == null && field.AllowsFillIn()) {
                             try {
                                 term = CreateMissingTermPath(field, trimmed);
                             } catch (__n9571a7e38acef1757c493517.QqkTi) {
@@ -74,7 +74,7 @@ namespace ListUpdaterEngine {
                         }
                     } else if ((object)field != null) {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(trimmed);
-                        if ((object)term == null && field.CZrFY()) {
+                        if ((object)term == null && field.AllowsFillIn()) {
                             try {
                                 term = ig(field, trimmed);
                             } catch (__n9571a7e38acef1757c493517.QqkTi) {
@@ -130,7 +130,7 @@ namespace ListUpdaterEngine {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
                             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term = FindTerm(field, label, lcid);
-                            if (term == null && field.CZrFY()) {
+                            if (term == null && field.AllowsFillIn()) {
                                 try {
                                     term = CreateMissingTermPath(field, label);
                                 } catch (__n9571a7e38acef1757c493517.QqkTi) {
@@ -184,7 +184,7 @@ namespace ListUpdaterEngine {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
                             __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(label);
-                            if ((object)term == null && field.CZrFY()) {
+                            if ((object)term == null && field.AllowsFillIn()) {
                                 try {
                                     term = ig(field, label);
                                 } catch (__n9571a7e38acef1757c493517.QqkTi) {
@@ -271,15 +271,15 @@ namespace ListUpdaterEngine {
                                             // value plus a separator, that prefix is added to the
                                             // candidate too. This makes rooted and unrooted paths
                                             // both compare equal to the term's own path.
-                                            if (parentPath.StartsWith(string.Concat(field.KQ05a(), u.apc()), System.StringComparison.InvariantCultureIgnoreCase)) {
-                                                candidatePath = string.Concat(field.KQ05a(), u.apc(), termPath.Substring(0, lastSeparator).Trim());
+                                            if (parentPath.StartsWith(string.Concat(field.GetRootTermId(), u.apc()), System.StringComparison.InvariantCultureIgnoreCase)) {
+                                                candidatePath = string.Concat(field.GetRootTermId(), u.apc(), termPath.Substring(0, lastSeparator).Trim());
                                             } else {
                                                 candidatePath = termPath.Substring(0, lastSeparator).Trim();
                                             }
                                         } else {
                                             // A term without a separator in its path sits at the
                                             // top level, so its parent is the field's root value.
-                                            candidatePath = field.KQ05a();
+                                            candidatePath = field.GetRootTermId();
                                         }
                                     }
                                     // The comparison ignores case, and the first candidate whose
@@ -313,10 +313,10 @@ namespace ListUpdaterEngine {
         internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails created = null;
             string failure = string.Empty;
-            if ((object)field != null && field.CZrFY()) {
+            if ((object)field != null && field.AllowsFillIn()) {
                 string[] parts = termPath.Split(new string[] { u.apc() }, System.StringSplitOptions.RemoveEmptyEntries);
                 string missingPath = string.Empty;
-                string parentId = field.KQ05a();
+                string parentId = field.GetRootTermId();
                 bool canCreate = true;
                 bool hasInvalidChars = false;
                 int lcid = field.GetList().__nc42249396cb3145d78cca72c();
@@ -345,7 +345,7 @@ namespace ListUpdaterEngine {
                         // Each prefix is rooted at the field's root value, so level i is looked up
                         // as root/parts[0..i]. This must use the same separator as FindTerm splits
                         // on.
-                        string partialPath = string.Concat(field.KQ05a(), u.apc(), string.Join(u.apc(), parts, 0, index + 1));
+                        string partialPath = string.Concat(field.GetRootTermId(), u.apc(), string.Join(u.apc(), parts, 0, index + 1));
                         Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails existing = FindTerm(field, partialPath, lcid);
                         if (existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
@@ -382,7 +382,7 @@ namespace ListUpdaterEngine {
         internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 ig(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
             __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
             string failure = string.Empty;
-            if ((object)field != null && field.CZrFY()) {
+            if ((object)field != null && field.AllowsFillIn()) {
                 string[] parts = termPath.Split(new string[] { u.apc() }, System.StringSplitOptions.RemoveEmptyEntries);
                 string missingPath = string.Empty;
                 string parentId = System.Guid.Empty.ToString();

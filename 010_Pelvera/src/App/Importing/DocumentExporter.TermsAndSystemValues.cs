@@ -16,16 +16,16 @@ namespace App.Importing
         {
             TermDetails ret = null;
             string errorMessage = string.Empty;
-            // When the cache is null or CZrFY reports false, no lookup happens and the method
+            // When the cache is null or AllowsFillIn reports false, no lookup happens and the method
             // returns null without an error.
-            if (termCache != null && termCache.CZrFY())
+            if (termCache != null && termCache.AllowsFillIn())
             {
                 // Empty segments are dropped, so doubled or trailing separators do not create
                 // empty levels. A path made only of separators gives no levels and returns null.
                 var pathTerms = termPath.Split(new[] { ImportMessages.ciy() }, StringSplitOptions.RemoveEmptyEntries);
                 var nonExistingLevelTerm = string.Empty;
                 var currentTermPath = string.Empty;
-                var currentTermId = termCache.KQ05a();
+                var currentTermId = termCache.GetRootTermId();
                 var hasValidTermName = true;
                 var isInvalidTermLabel = false;
                 var lcid = termCache.GetList().__nc42249396cb3145d78cca72c();
@@ -71,9 +71,9 @@ namespace App.Importing
                             break;
                         }
                         // The prefix always covers levels 0 through i. So when the loop ends,
-                        // currentTermId is the deepest existing level, or the root id from KQ05a
+                        // currentTermId is the deepest existing level, or the root id from GetRootTermId
                         // when not even the first level exists.
-                        currentTermPath = termCache.KQ05a() + ImportMessages.ciy() + string.Join(ImportMessages.ciy(), pathTerms, 0, i + 1);
+                        currentTermPath = termCache.GetRootTermId() + ImportMessages.ciy() + string.Join(ImportMessages.ciy(), pathTerms, 0, i + 1);
                         var term = FindTermDetails(termCache, currentTermPath, lcid);
                         if (term == null)
                         {
@@ -134,7 +134,7 @@ namespace App.Importing
         {
             CacheKey.TermInfo.TermReference ret = null;
             string errorMessage = string.Empty;
-            if (termCache != null && termCache.CZrFY())
+            if (termCache != null && termCache.AllowsFillIn())
             {
                 var pathTerms = termPath.Split(new[] { ImportMessages.ciy() }, StringSplitOptions.RemoveEmptyEntries);
                 var nonExistingLevelTerm = string.Empty;
