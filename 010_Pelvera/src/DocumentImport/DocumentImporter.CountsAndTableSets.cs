@@ -585,7 +585,7 @@ namespace DocumentImport
 			
 			fs = "";
 			
-			Eq3w6 = new DataTable();
+			fieldsTable = new DataTable();
 			fv = new DataTable();
 			F0Iah = new DataTable();
 			GX4LWZ = string.Empty;

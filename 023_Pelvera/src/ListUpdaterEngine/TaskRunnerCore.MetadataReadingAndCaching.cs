@@ -430,7 +430,7 @@ namespace ListUpdaterEngine
             return strSiteURL;
         }
 
-        public System.Data.DataTable dDs1p
+        public System.Data.DataTable PropertiesTable
         {
             get { return F0Iah; }
             set { F0Iah = value; }
@@ -449,9 +449,9 @@ namespace ListUpdaterEngine
                 // repeated calls do not add them twice.
                 if (F0Iah.Columns.Count == 0)
                 {
-                    dDs1p.Columns.Add(b.y.anm());
-                    dDs1p.Columns.Add(b.y.ann());
-                    dDs1p.Columns.Add(b.y.Һ());
+                    PropertiesTable.Columns.Add(b.y.anm());
+                    PropertiesTable.Columns.Add(b.y.ann());
+                    PropertiesTable.Columns.Add(b.y.Һ());
                 }
                 while (match.Success)
                 {

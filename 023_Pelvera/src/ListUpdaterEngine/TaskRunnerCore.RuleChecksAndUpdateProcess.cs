@@ -171,7 +171,7 @@ namespace ListUpdaterEngine
             gc = string.Empty;
             dateRules = new List<DateRule>();
             gd = string.Empty;
-            Eq3w6 = new DataTable();
+            fieldsTable = new DataTable();
             F0Iah = new DataTable();
             GX4LWZ = string.Empty;
             IivfM = string.Empty;

@@ -458,7 +458,7 @@ namespace ListUpdaterEngine
 
         }
 
-        public System.Data.DataTable dDs1p
+        public System.Data.DataTable PropertiesTable
         {
             get
             {
@@ -496,31 +496,31 @@ namespace ListUpdaterEngine
             // same table with name, value and status.
             if (this.F0Iah.Columns.Count == 0)
             {
-                dDs1p.Columns.Add(u.ace());
-                dDs1p.Columns.Add(u.acf());
-                dDs1p.Columns.Add(u.Ы());
+                PropertiesTable.Columns.Add(u.ace());
+                PropertiesTable.Columns.Add(u.acf());
+                PropertiesTable.Columns.Add(u.Ы());
             }
 
             if (isFolder)
             {
-                Eq3w6 = this.awp;
+                fieldsTable = this.awp;
             }
             else
             {
-                Eq3w6 = this.dw.Tables[tableName];
+                fieldsTable = this.dw.Tables[tableName];
             }
 
-            if (Eq3w6 != null)
+            if (fieldsTable != null)
             {
                 // Rows are fetched by primary key, not by position, so the key column must hold 0
                 // to Count-1. Row n is the one whose key is n, whatever its physical place in the
                 // table.
-                Eq3w6.PrimaryKey = new System.Data.DataColumn[] { Eq3w6.Columns[u.acg()] };
-                for (int index = 0; index < Eq3w6.Rows.Count; index++)
+                fieldsTable.PrimaryKey = new System.Data.DataColumn[] { fieldsTable.Columns[u.acg()] };
+                for (int index = 0; index < fieldsTable.Rows.Count; index++)
                 {
                     // A key missing from that range gives a null row here, and the next line then
                     // throws.
-                    functionRow = Eq3w6.Rows.Find(index);
+                    functionRow = fieldsTable.Rows.Find(index);
                     GX4LWZ = functionRow[u.ach()].ToString();
                     IivfM = "";
 
