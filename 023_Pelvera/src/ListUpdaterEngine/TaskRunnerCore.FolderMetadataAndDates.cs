@@ -38,7 +38,7 @@ namespace ListUpdaterEngine
 					hi = false;
 					ubryP = true;
 				}
-				kp(itemCreatedDate, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, listTemplateId, listBaseType, true);
+				kp(itemCreatedDate, hu, 0.0, hv, Rvpqe, hx, "", itemAuthor, hw, listTemplateId, listBaseType, true);
 			}
 			else
 			{
@@ -52,7 +52,7 @@ namespace ListUpdaterEngine
 					hi = false;
 					ubryP = true;
 				}
-				kp(itemCreatedDate, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, listTemplateId, listBaseType, true);
+				kp(itemCreatedDate, hu, 0.0, hv, Rvpqe, hx, "", itemAuthor, hw, listTemplateId, listBaseType, true);
 			}
 			kq(e);
 			// For a delete action none of the metadata is applied; only the row lookup, kp and kq

@@ -209,7 +209,7 @@ namespace ListUpdaterEngine
             itemCreatedDate = DateTime.Now;
             hu = DateTime.MinValue;
             hv = string.Empty;
-            WEw05 = string.Empty;
+            itemAuthor = string.Empty;
             hw = string.Empty;
             Rvpqe = string.Empty;
             hx = string.Empty;

@@ -37,7 +37,7 @@ namespace ListUpdaterEngine
                         this.ubryP = true;
                     }
                 }
-                this.hq(this.itemCreatedDate, this.dr, 0, this.ds, this.Rvpqe, this.du, "", this.WEw05, this.dt, this.listTemplateId, this.listBaseType, true);
+                this.hq(this.itemCreatedDate, this.dr, 0, this.ds, this.Rvpqe, this.du, "", this.itemAuthor, this.dt, this.listTemplateId, this.listBaseType, true);
             }
             else
             {
@@ -55,7 +55,7 @@ namespace ListUpdaterEngine
                         this.ubryP = true;
                     }
                 }
-                this.hq(this.itemCreatedDate, this.dr, 0, this.ds, this.Rvpqe, this.du, "", this.WEw05, this.dt, this.listTemplateId, this.listBaseType, true);
+                this.hq(this.itemCreatedDate, this.dr, 0, this.ds, this.Rvpqe, this.du, "", this.itemAuthor, this.dt, this.listTemplateId, this.listBaseType, true);
             }
             this.hr(e);
             // A folder being deleted needs no metadata, so none of the steps below run for it.

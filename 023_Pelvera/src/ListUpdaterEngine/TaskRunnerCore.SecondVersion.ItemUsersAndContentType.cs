@@ -749,7 +749,7 @@ namespace ListUpdaterEngine
         {
             this.itemCreatedDate = System.DateTime.Now;
             this.dr = System.DateTime.MinValue;
-            WEw05 = string.Empty;
+            itemAuthor = string.Empty;
             this.dt = string.Empty;
             ds = string.Empty;
             Rvpqe = string.Empty;
@@ -765,7 +765,7 @@ namespace ListUpdaterEngine
                     this.du = listItem.__n4c7869d08b6753c8fb8f4e0c();
                     // Only the part returned by umsqI is kept from each raw user value, not the
                     // full string.
-                    WEw05 = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
+                    itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
                     this.dt = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
                 }
             }

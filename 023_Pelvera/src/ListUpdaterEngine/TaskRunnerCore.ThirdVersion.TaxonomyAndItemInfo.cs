@@ -550,7 +550,7 @@ namespace ListUpdaterEngine {
         private void ij(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a source, bool useListItem) {
             itemCreatedDate = System.DateTime.Now;
             en = System.DateTime.MinValue;
-            WEw05 = string.Empty;
+            itemAuthor = string.Empty;
             ep = string.Empty;
             eo = string.Empty;
             Rvpqe = string.Empty;
@@ -567,7 +567,7 @@ namespace ListUpdaterEngine {
                         eo = listItem.BYp5WZ();
                         Rvpqe = listItem.__na9ab47c819acd40444456dc7();
                         eq = listItem.__n4c7869d08b6753c8fb8f4e0c();
-                        WEw05 = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
+                        itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.nQbPw());
                         ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(listItem.__n8656618e6938e81df7f94dcc());
                     }
                 } else if (source.__ncaf97de34d89f8a7e0b0c006()) {
@@ -576,7 +576,7 @@ namespace ListUpdaterEngine {
                     eo = source.RpBinZ();
                     Rvpqe = source.__na9ab47c819acd40444456dc7();
                     eq = source.__n4c7869d08b6753c8fb8f4e0c();
-                    WEw05 = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.nQbPw());
+                    itemAuthor = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.nQbPw());
                     ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.__n8656618e6938e81df7f94dcc());
                 }
             } catch (System.Exception error) {
