@@ -39,7 +39,7 @@ namespace a
 
             Dictionary<SPField, string> fieldValues = new Dictionary<SPField, string>();
 
-            FKqCY = false;
+            _versionSuppressRequired = false;
             objectType = RemoteObjectType.None;
             remoteObject = null;
 

@@ -735,7 +735,7 @@ namespace App.Importing
 						{
 							CheckOutDocument(webObj);
 						}
-						if ((int) identity.RequestManager.xFLKoZ() <= 1 && FKqCY && !webObj.__n3a58cf484cbab43c1b6169c8())
+						if ((int) identity.RequestManager.xFLKoZ() <= 1 && _versionSuppressRequired && !webObj.__n3a58cf484cbab43c1b6169c8())
 						{
 							CheckOutDocument(webObj);
 						}
@@ -748,13 +748,13 @@ namespace App.Importing
 					// metadata pass below then runs again whatever the result here.
 					try
 					{
-						webObj.__nb1de322261b38d327e7f44a5(!FKqCY, errMsg);
+						webObj.__nb1de322261b38d327e7f44a5(!_versionSuppressRequired, errMsg);
 						webObj.ResetStatus();
 						if (webObj.__n3a58cf484cbab43c1b6169c8())
 						{
-							if (FKqCY)
+							if (_versionSuppressRequired)
 							{
-								// When FKqCY is set, document fields are applied first.
+								// When _versionSuppressRequired is set, document fields are applied first.
 								// SetDocumentMetadata follows only if that step returns a
 								// non-empty message.
 								clearMsg = ApplyDocumentFields(webObj, errMsg);
@@ -783,7 +783,7 @@ namespace App.Importing
 					try
 					{
 						webObj.ResetStatus();
-						if (FKqCY && webObj.__n3a58cf484cbab43c1b6169c8())
+						if (_versionSuppressRequired && webObj.__n3a58cf484cbab43c1b6169c8())
 						{
 							clearMsg = ApplyDocumentFields(webObj, errMsg);
 							if (clearMsg != string.Empty)

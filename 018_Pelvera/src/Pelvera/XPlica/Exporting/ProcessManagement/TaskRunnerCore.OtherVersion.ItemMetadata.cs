@@ -495,15 +495,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
                 {
                     updateDetails = lj(listItem);
-                    // The remote write is used only when there is something to send: FKqCY,
+                    // The remote write is used only when there is something to send: _versionSuppressRequired,
                     // UUlxKZ, or a non-empty update type.
-                    if (FKqCY || UUlxKZ || updateDetails.UpdateType != Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateNone)
+                    if (_versionSuppressRequired || UUlxKZ || updateDetails.UpdateType != Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateNone)
                     {
                         if (IsRomWSAccessible)
                         {
                             if (listItem.__ncaf97de34d89f8a7e0b0c006())
                             {
-                                dz.UpdateListItem(listItem, FKqCY, updateDetails);
+                                dz.UpdateListItem(listItem, _versionSuppressRequired, updateDetails);
                             }
                             else
                             {
@@ -640,14 +640,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     if (listItem.__ncaf97de34d89f8a7e0b0c006())
                     {
-                        dz.UpdateListItemByID(listItem, FKqCY);
+                        dz.UpdateListItemByID(listItem, _versionSuppressRequired);
                     }
                     else
                     {
                         if (UUlxKZ)
                         {
                             succeeded = listItem.D9k1V();
-                            dz.UpdateListItemByID(listItem, FKqCY);
+                            dz.UpdateListItemByID(listItem, _versionSuppressRequired);
                         }
                         else
                         {
