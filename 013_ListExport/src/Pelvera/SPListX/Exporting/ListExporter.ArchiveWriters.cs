@@ -190,10 +190,10 @@ namespace Pelvera.SPListX.Exporting {
                         to.kx = "File already exists";
                     }
 
-                    if (!result && to.nc5jg)
+                    if (!result && to.exportFailed)
                     {
                         to.pg(filePath);
-                        to.nc5jg = false;
+                        to.exportFailed = false;
                     }
                 }
                 catch (Exception ex)
@@ -694,10 +694,10 @@ namespace Pelvera.SPListX.Exporting {
 
                             // A failed write clears the pending state through pg only once, then
                             // resets the flag.
-                            if (!result && this.owner.nc5jg)
+                            if (!result && this.owner.exportFailed)
                             {
                                 this.owner.pg(filePath);
-                                this.owner.nc5jg = false;
+                                this.owner.exportFailed = false;
                             }
 
                             // These dates are applied to the package file in Dispose when the
@@ -794,10 +794,10 @@ namespace Pelvera.SPListX.Exporting {
 
                             this.owner.ku = this.packagePath;
 
-                            if (!result && this.owner.nc5jg)
+                            if (!result && this.owner.exportFailed)
                             {
                                 this.owner.pg(filePath);
-                                this.owner.nc5jg = false;
+                                this.owner.exportFailed = false;
                             }
 
                             this.packageCreatedDate = createdDate;

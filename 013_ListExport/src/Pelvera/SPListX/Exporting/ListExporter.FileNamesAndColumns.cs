@@ -289,7 +289,7 @@ namespace Pelvera.SPListX.Exporting
 			__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a streamExport = null;
 			__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 streamVersionExport = null;
 			// Reset before every call. It ends up true only when writing the content failed.
-			nc5jg = false;
+			exportFailed = false;
 
 			try
 			{
@@ -420,13 +420,13 @@ namespace Pelvera.SPListX.Exporting
 							{
 								streamVersionExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 							}
-							nc5jg = false;
+							exportFailed = false;
 							writeSuccessful = true;
 						}
 						catch (Exception contentExp)
 						{
 							writeSuccessful = false;
-							nc5jg = true;
+							exportFailed = true;
 							__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.bah(), contentExp.Message, fileURL });
 
@@ -447,7 +447,7 @@ namespace Pelvera.SPListX.Exporting
 									{
 										streamVersionExport.__nc32e9de7ff69716fc541cbc5(binaryWriter, default(Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType));
 									}
-									nc5jg = false;
+									exportFailed = false;
 									writeSuccessful = true;
 								}
 								else
@@ -465,7 +465,7 @@ namespace Pelvera.SPListX.Exporting
 								ResultRemarks = be.bad();
 								ef = be.aiz();
 								writeSuccessful = false;
-								nc5jg = true;
+								exportFailed = true;
 
 								__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.baj(), ex.Message, fileURL });
