@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting {
             string itemName;
             System.Func<string> permissionReader = null;
             ListExporter.be closure = new ListExporter.be();
-            closure.IKGNs = folder;
+            closure.folder = folder;
             closure.parentExporter = this;
             exportAsItem = false;
             permissionTask = null;
@@ -467,8 +467,8 @@ namespace Pelvera.SPListX.Exporting {
                             }
                             permissionTask = factory.StartNew(permissionReader);
                         }
-                        kt = closure.IKGNs.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                        contentType = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(closure.IKGNs.__na9ab47c819acd40444456dc7());
+                        kt = closure.folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                        contentType = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(closure.folder.__na9ab47c819acd40444456dc7());
                         // For lists of type 0, every folder is exported as an item. For type 1,
                         // exportAsItem stays false in both outcomes of the inner check.
                         if (currentList.__n44743630dc4ac83e8f128480() == 1) {
@@ -480,8 +480,8 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         if (umLokZ) {
                             if (exportAsItem) {
-                                itemName = pj(closure.IKGNs.__n0e1977c003de40bf4804af25());
-                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
+                                itemName = pj(closure.folder.__n0e1977c003de40bf4804af25());
+                                ExportItemAndAttachments(folderPath, itemName, 1d, closure.folder.__n0e1977c003de40bf4804af25(), true, listId);
                                 CZZm0Z(folderUrl);
                                 LoggedObjectPath = string.Concat(folderUrl, bg.җ());
                                 OOkLy = 1;
@@ -494,9 +494,9 @@ namespace Pelvera.SPListX.Exporting {
                                     jh = permissionTask.Result;
                                 }
                                 if (hw.Metadata.CreateMetadataFile) {
-                                    pl(closure.IKGNs.GetList(), closure.IKGNs.GetListItemProperties(), closure.IKGNs.__n90d944290d5a871ef9c998ce(), closure.IKGNs.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
+                                    pl(closure.folder.GetList(), closure.folder.GetListItemProperties(), closure.folder.__n90d944290d5a871ef9c998ce(), closure.folder.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
                                 }
-                                po(closure.IKGNs.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
+                                po(closure.folder.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
                             }
                         }
                     }
