@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
                                                         if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
-                                                                MetadataFileWriter = new imJFq(this);
+                                                                MetadataFileWriter = new XlsxMetadataWriter(this);
                                                             }
                                                         }
                                                         else
@@ -373,7 +373,7 @@ namespace Pelvera.SPListX.Exporting
                                                     {
                                                         var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                         xmlFileWriter.vLxPR();
-                                                        xmlFileWriter.wTKg1();
+                                                        xmlFileWriter.SaveDocument();
                                                     }
                                                 }
                                             }
@@ -414,7 +414,7 @@ namespace Pelvera.SPListX.Exporting
                                                     {
                                                         var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                         xmlFileWriter.vLxPR();
-                                                        xmlFileWriter.wTKg1();
+                                                        xmlFileWriter.SaveDocument();
                                                     }
                                                 }
                                             }
@@ -550,7 +550,7 @@ namespace Pelvera.SPListX.Exporting
                                                         if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
-                                                                MetadataFileWriter = new imJFq(this);
+                                                                MetadataFileWriter = new XlsxMetadataWriter(this);
                                                             }
                                                         }
                                                         else
@@ -674,7 +674,7 @@ namespace Pelvera.SPListX.Exporting
                                                             {
                                                                 var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                                 xmlFileWriter.vLxPR();
-                                                                xmlFileWriter.wTKg1();
+                                                                xmlFileWriter.SaveDocument();
                                                             }
                                                         }
                                                     }
@@ -705,7 +705,7 @@ namespace Pelvera.SPListX.Exporting
                                                             {
                                                                 var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                                 xmlFileWriter.vLxPR();
-                                                                xmlFileWriter.wTKg1();
+                                                                xmlFileWriter.SaveDocument();
                                                             }
                                                         }
                                                     }

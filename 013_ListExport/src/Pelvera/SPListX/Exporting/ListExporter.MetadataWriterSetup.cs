@@ -35,7 +35,7 @@ namespace Pelvera.SPListX.Exporting
 								// before.
 								if ((st.ZLQ3L == bg.aex()) && (!(st.hw.SearchRuleSettings.EnableSearchBuffering)))
 								{
-									st.MetadataFileWriter = new imJFq((IMetadataTracker)st);
+									st.MetadataFileWriter = new XlsxMetadataWriter((IMetadataTracker)st);
 								}
 								else
 								{

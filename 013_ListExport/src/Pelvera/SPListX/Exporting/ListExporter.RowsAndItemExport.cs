@@ -65,11 +65,11 @@ namespace Pelvera.SPListX.Exporting
                                     this.MetadataFileWriter = new iks19Z(this);
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.XLSX:
-                                    // imJFq is used only when ZLQ3L equals b.ar.bam() and search
+                                    // XlsxMetadataWriter is used only when ZLQ3L equals b.ar.bam() and search
                                     // buffering is off. Every other XLSX case uses Mou8UZ.
                                     if (this.ZLQ3L == b.ar.bam() && !this.fz.SearchRuleSettings.EnableSearchBuffering)
                                     {
-                                        this.MetadataFileWriter = new imJFq(this);
+                                        this.MetadataFileWriter = new XlsxMetadataWriter(this);
                                     }
                                     else
                                     {
@@ -150,7 +150,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
                                     definitionWriter.vLxPR();
-                                    definitionWriter.wTKg1();
+                                    definitionWriter.SaveDocument();
                                 }
                             }
                             else
@@ -173,7 +173,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
                                     definitionWriter.vLxPR();
-                                    definitionWriter.wTKg1();
+                                    definitionWriter.SaveDocument();
                                 }
 
                             }

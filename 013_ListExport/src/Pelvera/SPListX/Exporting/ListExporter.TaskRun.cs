@@ -761,10 +761,10 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 case MetadataOptions.MetadataFileType.CSV: MetadataFileWriter = new ab((IMetadataTracker)this); break;
                                 case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new iks19Z((IMetadataTracker)this); break;
-                                // The XLSX writer imJFq is used only in the bam mode with search
+                                // The XLSX writer XlsxMetadataWriter is used only in the bam mode with search
                                 // buffering off. Every other XLSX case uses Mou8UZ.
                                 case MetadataOptions.MetadataFileType.XLSX: if (ZLQ3L == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
-                                        MetadataFileWriter = new imJFq((IMetadataTracker)this); else MetadataFileWriter = new Mou8UZ(this); break;
+                                        MetadataFileWriter = new XlsxMetadataWriter((IMetadataTracker)this); else MetadataFileWriter = new Mou8UZ(this); break;
                                 case MetadataOptions.MetadataFileType.XML: MetadataFileWriter = new NaK7n((IMetadataTracker)this); break;
                             }
                             fileScope.metadataFileName = string.Empty;
@@ -806,7 +806,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
                                     xmlMgr.vLxPR();
-                                    xmlMgr.wTKg1();
+                                    xmlMgr.SaveDocument();
                                 }
                             }
                             else
@@ -834,7 +834,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName);
                                     xmlMgr.vLxPR();
-                                    xmlMgr.wTKg1();
+                                    xmlMgr.SaveDocument();
                                 }
 
                             }
