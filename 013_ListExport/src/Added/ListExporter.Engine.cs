@@ -223,7 +223,7 @@ namespace ListExport
             _statis_listsCount++;
         }
 
-        private void AkYR6()
+        private void PublishProgress()
         {
             Lrplb();
         }

@@ -717,7 +717,7 @@ namespace ListExport
                 }
 
                 // Search results are handled only in the ReadStringAt758Len8 mode; in any other
-                // mode, the code goes straight to AkYR6 and the summary.
+                // mode, the code goes straight to PublishProgress and the summary.
                 if (ZLQ3L != null && ZLQ3L == StringTable.ReadStringAt758Len8())
                 {
                     dn = StringTable.ReadText226();
@@ -993,8 +993,8 @@ namespace ListExport
                         }
                     }
                 }
-                // AkYR6 runs before the summary is written, and only on the search path.
-                AkYR6();
+                // PublishProgress runs before the summary is written, and only on the search path.
+                PublishProgress();
 
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 

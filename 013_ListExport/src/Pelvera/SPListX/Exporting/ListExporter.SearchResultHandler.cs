@@ -131,7 +131,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					if (null != tc.YPqf0Z)
 					{
-						tc.AkYR6();
+						tc.PublishProgress();
 					}
 					// A finished run reports aep when failedCount is above zero and aeq otherwise.
 					if ((ListExporter.ExportResult.Complete == tc.mh) || (ListExporter.ExportResult.CompletedWithFailures == tc.mh))

@@ -594,8 +594,8 @@ namespace Pelvera.SPListX.Exporting
                         { mh = ExportResult.Complete; }
                     }
                 }
-                // AkYR6 runs for every search hit, even when no branch ran.
-                AkYR6();
+                // PublishProgress runs for every search hit, even when no branch ran.
+                PublishProgress();
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                 if (mh == ExportResult.Complete || mh == 0)
                 {

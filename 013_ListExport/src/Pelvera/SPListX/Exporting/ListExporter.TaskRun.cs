@@ -277,7 +277,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                 }
 
-                AkYR6();
+                PublishProgress();
                 TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
                 // Incomplete is never assigned in this method, but fl can already hold it from
