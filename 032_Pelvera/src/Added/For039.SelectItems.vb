@@ -127,7 +127,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
             Get
                 Dim value As Integer
                 If Integer.TryParse(ListType, value) Then Return CType(value, SPListTemplateType)
-                Return CType(-1, SPListTemplateType)
+                Return SPListTemplateType.InvalidType
             End Get
         End Property
 
