@@ -159,7 +159,7 @@ Friend Class PostMigrationSettingsPage
             ' When No is selected, any target text or checkbox state the user entered is
             ' discarded. Option 0 is stored with the backup folder path and timestamp folder
             ' creation switched on.
-            _moveOption = CType(0, MoveOptions)
+            _moveOption = MoveOptions.None
             _targetLocation = DMS.TaskManager.BackupFolderPath
             _isTimeStampFolderCreation = True
         End If
