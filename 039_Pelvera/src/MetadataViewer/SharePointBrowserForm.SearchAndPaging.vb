@@ -41,12 +41,12 @@ Partial Public Class SharePointBrowserForm
         Dim isEnabled As Boolean
         ' And, not AndAlso, so GetVersion is called even when the service type alone already
         ' disables the controls. An exception from it is not caught in this method.
-        isEnabled = _sourceSearchServiceType <> CType(3, Remoting.Search.SearchServiceType) And lookupService.GetServerInfo().GetVersion() >= 1
+        isEnabled = _sourceSearchServiceType <> Remoting.Search.SearchServiceType.None And lookupService.GetServerInfo().GetVersion() >= 1
         ValueTextBox.Enabled = isEnabled
         CloseButton.Enabled = isEnabled
         ' Enabled only when the source service type is 1, independent of the version check above.
         DestinationLink.Enabled = _sourceSearchServiceType = CType(1, Remoting.Search.SearchServiceType)
-        isEnabled = _destinationSearchServiceType <> CType(3, Remoting.Search.SearchServiceType) And secondaryLookupService.GetServerInfo().GetVersion() >= 1
+        isEnabled = _destinationSearchServiceType <> Remoting.Search.SearchServiceType.None And secondaryLookupService.GetServerInfo().GetVersion() >= 1
         NameTextBox.Enabled = isEnabled
         BrowseButton2.Enabled = isEnabled
         ' Enabled only when the destination service type is 1, independent of the version check
