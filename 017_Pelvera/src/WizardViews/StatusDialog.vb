@@ -33,7 +33,7 @@ Namespace WizardViews
         Public Sub New()
             InitializeComponent()
             ' When the language code is 1041 the ja_JP resource set is used, and en_US otherwise.
-            If Logging.AppLogger.Instance.ProductLanguageCode = 1041 Then
+            If Logging.AppLogger.Instance.ProductLanguageCode = Pelvera.Windows.Application.Schedule.LanguageID.JAPANESE Then
                 data = New ResourceManager("ApplicationDialogs.ja_JP", System.Reflection.Assembly.GetExecutingAssembly())
             Else
                 data = New ResourceManager("ApplicationDialogs.en_US", System.Reflection.Assembly.GetExecutingAssembly())

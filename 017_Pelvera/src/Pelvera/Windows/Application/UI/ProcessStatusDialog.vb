@@ -45,7 +45,7 @@ Namespace Pelvera.Windows.Application.UI
             InitializeComponent()
             ' 1041 is the Windows locale ID for Japanese. Any other product language gets the
             ' other resource set.
-            If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+            If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = Schedule.LanguageID.JAPANESE Then
                 m_resourceManger = New System.Resources.ResourceManager(My.m.д, System.Reflection.Assembly.GetExecutingAssembly())
             Else
                 m_resourceManger = New System.Resources.ResourceManager(My.m.е, System.Reflection.Assembly.GetExecutingAssembly())

@@ -25,7 +25,7 @@ Public Class UsageInformationDialog
         InitializeComponent()
 
         ' For non english language.
-        If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+        If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = Schedule.LanguageID.JAPANESE Then
             ' 1041 is the Windows locale ID for Japanese. Any other language code uses the default
             ' strings file.
             m_resourceManger = New System.Resources.ResourceManager(My.Resources.Resource.JapResStringsFilePath, _
