@@ -271,7 +271,7 @@ Public Class FilterListView
     Friend Sub ApplyLanguage()
         ' Language code 1041 selects the fga() resources, and every other code uses fdq(). rm must
         ' be assigned before LoadColumns runs, because LoadColumns reads from it.
-        If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+        If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = Pelvera.Windows.Application.Schedule.LanguageID.JAPANESE Then
             rm = New ResourceManager(ResourceStrings.fga(), System.Reflection.Assembly.GetExecutingAssembly)
         Else
             rm = New ResourceManager(ResourceStrings.fdq(), System.Reflection.Assembly.GetExecutingAssembly)
@@ -364,7 +364,7 @@ Public Class FilterListView
     ''' </summary>
     Public Shadows Sub Refresh()
         Try
-            If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+            If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = Pelvera.Windows.Application.Schedule.LanguageID.JAPANESE Then
                 rm = New ResourceManager(ResourceStrings.fga(), System.Reflection.Assembly.GetExecutingAssembly)
             Else
                 rm = New ResourceManager(ResourceStrings.fdq(), System.Reflection.Assembly.GetExecutingAssembly)

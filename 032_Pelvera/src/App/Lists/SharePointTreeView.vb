@@ -367,7 +367,7 @@ Namespace App.Lists
             Try
                 ' Language code 1041 selects the Japanese string table; any other code uses
                 ' English. This must run before loaders that read _resources.
-                If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+                If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = Pelvera.Windows.Application.Schedule.LanguageID.JAPANESE Then
                     _resources = New System.Resources.ResourceManager("Pelvera.SharePoint.FolderView.Resources.jp-strings", System.Reflection.Assembly.GetExecutingAssembly())
                 Else
                     _resources = New System.Resources.ResourceManager("Pelvera.SharePoint.FolderView.Resources.en-strings", System.Reflection.Assembly.GetExecutingAssembly())
@@ -1594,7 +1594,7 @@ Namespace App.Lists
                 _web = web
                 ' Counting starts at _progressBase as set before CollectLists is called.
                 _processed = _tree._progressBase
-                If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+                If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = Pelvera.Windows.Application.Schedule.LanguageID.JAPANESE Then
                     _resources = New System.Resources.ResourceManager("Pelvera.SharePoint.FolderView.Resources.jp-strings", System.Reflection.Assembly.GetExecutingAssembly())
                 Else
                     _resources = New System.Resources.ResourceManager("Pelvera.SharePoint.FolderView.Resources.en-strings", System.Reflection.Assembly.GetExecutingAssembly())
@@ -1646,7 +1646,7 @@ Namespace App.Lists
                 _tree = tree
                 _folderNode = folderNode
                 _processed = 0
-                If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+                If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = Pelvera.Windows.Application.Schedule.LanguageID.JAPANESE Then
                     _resources = New System.Resources.ResourceManager("Pelvera.SharePoint.FolderView.Resources.jp-strings", System.Reflection.Assembly.GetExecutingAssembly())
                 Else
                     _resources = New System.Resources.ResourceManager("Pelvera.SharePoint.FolderView.Resources.en-strings", System.Reflection.Assembly.GetExecutingAssembly())
