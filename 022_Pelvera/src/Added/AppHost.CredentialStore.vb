@@ -98,7 +98,7 @@ Namespace AppHost
         End Function
 
         ''' <summary>True when the name is the signed-on account (domain\user), which needs no stored profile.</summary>
-        Public Shared Function o0cs6Z(ByVal userName As String) As Boolean
+        Public Shared Function IsCurrentUser(ByVal userName As String) As Boolean
             Return String.Equals(userName, Environment.UserDomainName & "\" & Environment.UserName, StringComparison.OrdinalIgnoreCase)
         End Function
 
