@@ -726,7 +726,7 @@ namespace BdcFields
                         {
                             if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {
-                                displayValue = entry.no3osZ;
+                                displayValue = entry.SecondaryFieldValue;
                                 value = displayValue;
                             }
 
@@ -750,7 +750,7 @@ namespace BdcFields
                                         {
                                             // The recursive call writes into the same metadata
                                             // collection, and its error text is discarded.
-                                            ApplyFieldValue(relatedField, entry.no3osZ, out relatedDisplayValue);
+                                            ApplyFieldValue(relatedField, entry.SecondaryFieldValue, out relatedDisplayValue);
                                             break;
                                         }
                                     }

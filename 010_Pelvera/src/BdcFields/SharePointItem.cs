@@ -887,7 +887,7 @@ namespace BdcFields
                         {
                             if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {
-                                displayValue = entry.no3osZ;
+                                displayValue = entry.SecondaryFieldValue;
                                 value = displayValue;
                             }
 
@@ -911,7 +911,7 @@ namespace BdcFields
                                             // failure in a related field never shows in this
                                             // field's result and only reaches the log if it
                                             // throws.
-                                            MapFieldValue(related, entry.no3osZ, out relatedDisplayValue);
+                                            MapFieldValue(related, entry.SecondaryFieldValue, out relatedDisplayValue);
                                             break;
                                         }
                                     }

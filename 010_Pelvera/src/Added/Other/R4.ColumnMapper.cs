@@ -184,7 +184,7 @@ namespace d
             }
 
             /// <summary>The secondary field's value.</summary>
-            internal string no3osZ
+            internal string SecondaryFieldValue
             {
                 get { return details.SecondaryBdcFieldValue; }
             }
