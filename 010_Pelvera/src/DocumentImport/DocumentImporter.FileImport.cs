@@ -901,9 +901,9 @@ namespace DocumentImport
                                             // The check-in comment is copied into the shared
                                             // setting only while that setting is empty. It then
                                             // stays in place for every later file in the run.
-                                            if (string.IsNullOrEmpty(AppConfig2.CheckInSettings.oPGmyZ))
+                                            if (string.IsNullOrEmpty(AppConfig2.CheckInSettings.CheckInComment))
                                             {
-                                                AppConfig2.CheckInSettings.oPGmyZ = SourceFileData.CheckInComment;
+                                                AppConfig2.CheckInSettings.CheckInComment = SourceFileData.CheckInComment;
                                             }
                                             if (this.TrySetItemPermissions(SourceFileData))
                                             {

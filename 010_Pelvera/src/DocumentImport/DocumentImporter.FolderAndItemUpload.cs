@@ -917,7 +917,7 @@ namespace DocumentImport {
             string errorText = string.Empty;
             try
             {
-                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.oPGmyZ, false);
+                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.CheckInComment, false);
                 // Tries the check-in with the flag set to true first. Any error other than a SOAP
                 // fault is retried once with the flag set to false.
                 document.CheckIn(comment, true);
@@ -933,7 +933,7 @@ namespace DocumentImport {
                 result = false;
                 try
                 {
-                    comment = ExpandPathTemplate(AppConfig2.CheckInSettings.oPGmyZ, false);
+                    comment = ExpandPathTemplate(AppConfig2.CheckInSettings.CheckInComment, false);
                     // The format call has no arguments, so braces in the expanded comment make it
                     // throw and this retry fail.
                     document.CheckIn(string.Format(comment, new object[0]), false);
@@ -964,7 +964,7 @@ namespace DocumentImport {
             string comment = string.Empty;
             try
             {
-                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.oPGmyZ, false);
+                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.CheckInComment, false);
                 document.CheckInOverwrite(comment);
             }
             catch (global::System.Web.Services.Protocols.SoapException ex)
