@@ -612,7 +612,7 @@ namespace ListExport
         private string itemVersionLabel;
         private string lastListUrl = string.Empty;
         private string MetadataPath;
-        private string mnq5sZ;
+        private string searchResultUrl;
         private int pageMaximumLimit;
         private __n9571a7e38acef1757c493517.ListNode ppyWz;
         private List<App.ExportFilters.CompositeRule> rulesCollectionObject;

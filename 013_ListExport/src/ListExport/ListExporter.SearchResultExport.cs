@@ -33,9 +33,9 @@ namespace ListExport
                     if (url.Contains(StringTable.ReadText025()))
                         url = url.Substring(0, url.LastIndexOf(StringTable.ReadText025()));
 
-                    this.pv.mnq5sZ = this.pv.UnescapeValue(url);
-                    this.pv.QHQfc = this.pv.mnq5sZ;
-                    this.pv.ObjectUrl = this.pv.mnq5sZ;
+                    this.pv.searchResultUrl = this.pv.UnescapeValue(url);
+                    this.pv.QHQfc = this.pv.searchResultUrl;
+                    this.pv.ObjectUrl = this.pv.searchResultUrl;
                     this.pv.YkOpB = false;
                     try
                     {
@@ -71,7 +71,7 @@ namespace ListExport
                             // The factory must be configured before FetchRemoteObject uses it.
                             this.pv.hd.Hhb6wZ(ConnectionType.ADO);
 
-                            remoteListObject = this.pv.FetchRemoteObject(this.pv.mnq5sZ, this.pv.hd, ref objectType);
+                            remoteListObject = this.pv.FetchRemoteObject(this.pv.searchResultUrl, this.pv.hd, ref objectType);
 
                             // Lookup failure: records status -700, writes the item row, the
                             // summary row and the data set file, and then logs the object type and
