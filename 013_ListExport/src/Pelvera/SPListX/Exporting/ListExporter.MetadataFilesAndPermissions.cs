@@ -219,7 +219,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.MDB:
                                                 {
                                                     {
-                                                        MetadataFileWriter = new iks19Z(this);
+                                                        MetadataFileWriter = new AccessExporter(this);
                                                     }
                                                     break;
                                                 }
@@ -539,7 +539,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.MDB:
                                                 {
                                                     {
-                                                        MetadataFileWriter = new iks19Z(this);
+                                                        MetadataFileWriter = new AccessExporter(this);
                                                     }
                                                     break;
                                                 }

@@ -26,7 +26,7 @@ namespace Pelvera.SPListX.Exporting
 								st.MetadataFileWriter = new aj((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.MDB:
-								st.MetadataFileWriter = new iks19Z((IMetadataTracker)st);
+								st.MetadataFileWriter = new AccessExporter((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XLSX:
 								// The buffered writer is used unless this run matches the value

@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
                                     this.MetadataFileWriter = new ab(this);
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.MDB:
-                                    this.MetadataFileWriter = new iks19Z(this);
+                                    this.MetadataFileWriter = new AccessExporter(this);
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.XLSX:
                                     // imJFq is used only when ZLQ3L equals b.ar.bam() and search

@@ -760,7 +760,7 @@ namespace Pelvera.SPListX.Exporting
                             switch (fz.Metadata.MetadataFileFormat)
                             {
                                 case MetadataOptions.MetadataFileType.CSV: MetadataFileWriter = new ab((IMetadataTracker)this); break;
-                                case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new iks19Z((IMetadataTracker)this); break;
+                                case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new AccessExporter((IMetadataTracker)this); break;
                                 // The XLSX writer imJFq is used only in the bam mode with search
                                 // buffering off. Every other XLSX case uses Mou8UZ.
                                 case MetadataOptions.MetadataFileType.XLSX: if (ZLQ3L == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
