@@ -802,7 +802,7 @@ namespace Pelvera.SPListX.Exporting
                         na.DispatchSearchResult(collectResult.BYp5WZ(), 
                             collectResult.__n96721c4975aac70a023ed9e8(),
                             collectResult.__nc946250ae964604b0d3a5acf().ToString(), 
-                            collectResult.evyBUZ().ToString()
+                            collectResult.Modified().ToString()
                             );
                     }
                     else

@@ -677,14 +677,14 @@ namespace Pelvera.SPListX.Exporting
                                                             searchData.BYp5WZ(),
                                                             searchData.__n96721c4975aac70a023ed9e8(),
                                                             searchData.__nc946250ae964604b0d3a5acf().ToString(),
-                                                            searchData.evyBUZ().ToString()
+                                                            searchData.Modified().ToString()
                                                         });
 
                         ue.DispatchSearchResult(
                             searchData.BYp5WZ(),
                             searchData.__n96721c4975aac70a023ed9e8(),
                             searchData.__nc946250ae964604b0d3a5acf().ToString(),
-                            searchData.evyBUZ().ToString()
+                            searchData.Modified().ToString()
                         );
                     }
                     else
