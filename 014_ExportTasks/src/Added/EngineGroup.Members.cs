@@ -88,7 +88,7 @@ namespace ExportTasks
 
         internal ConcurrentDictionary<int, ResolutionCaches> t9ouSZ => pageCaches;
 
-        internal ExtendedActionLogWriter a05Z4Z => extendedLog;
+        internal ExtendedActionLogWriter ExtendedLog => extendedLog;
 
         /// <summary>The program's runner interface (App.Core.ITaskRunner): runs the task to its end.</summary>
         public Pelvera.SPListX.RunTaskResult RunTask(string taskName, ref bool isScheduleRun)

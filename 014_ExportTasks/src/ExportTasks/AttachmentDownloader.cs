@@ -269,7 +269,7 @@ namespace ExportTasks
                     _FileUpdateRow.ExportedBytes = _FileSize;
                 }
 
-                _SubTask.Session.a05Z4Z.ph(_FileUpdateRow);
+                _SubTask.Session.ExtendedLog.ph(_FileUpdateRow);
             }
             catch (Exception ex)
             {

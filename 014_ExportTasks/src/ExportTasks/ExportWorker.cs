@@ -829,7 +829,7 @@ namespace ExportTasks
                 {
                     exportStatistics.ExportedBytes = fileStatistics.ByteCount;
                 }
-                task.Session.a05Z4Z.ph(exportStatistics);
+                task.Session.ExtendedLog.ph(exportStatistics);
             }
             catch (Exception ex)
             {
