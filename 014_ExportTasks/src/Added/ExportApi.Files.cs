@@ -101,7 +101,7 @@ namespace ExportApi
 
         public Task<IList<ExportAttachment>> __nfc0d25438ea2676ecba47270() => GetAttachmentsAsync();
 
-        public bool Y1Nn6Z() => Target.HasAttachments;
+        public bool HasAttachments() => Target.HasAttachments;
 
         public async Task<ItemDetails> nQbPw()
         {

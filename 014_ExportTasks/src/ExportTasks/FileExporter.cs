@@ -409,10 +409,10 @@ namespace ExportTasks
                     )
                 );
 
-                // The folders are created only when Y1Nn6Z() is true. The item folder must exist
+                // The folders are created only when HasAttachments() is true. The item folder must exist
                 // before the attachment subfolder is created under it. Destination is cleared
                 // otherwise so no stale path is reported.
-                if (this.tf.Y1Nn6Z())
+                if (this.tf.HasAttachments())
                 {
                     FileSystem.LongPathFile2.CreateDirectory(this.exportFolder);
                     this.Settings.HasPendingWork = true;

@@ -171,7 +171,7 @@ namespace Pelvera.SPListX.Exporting
 			try
 			{
 				if (hc.FileOptions.AttachmentFolderName != null &&
-					item.Y1Nn6Z())
+					item.HasAttachments())
 				{
 					strValue = hc.FileOptions.AttachmentFolderName;
 					strValue = strValue.Replace(be.akb(), item.GetList().BYp5WZ());
