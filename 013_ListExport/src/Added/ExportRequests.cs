@@ -18,7 +18,7 @@ namespace ExportRequests
         }
 
         /// <summary>The credentials of the source site.</summary>
-        public ICredentials eCA40Z()
+        public ICredentials GetCredentials()
         {
             return credentials;
         }

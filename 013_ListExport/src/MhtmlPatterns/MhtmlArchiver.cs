@@ -232,7 +232,7 @@ namespace WebContent
         HttpWebRequest httpWebRequest =
           (HttpWebRequest)WebRequest.Create(url);
         httpWebRequest.Credentials =
-          requestManager.eCA40Z();
+          requestManager.GetCredentials();
         // Sends the body without waiting for a 100-Continue reply, which some servers and proxies
         // handle badly.
         httpWebRequest.ServicePoint.Expect100Continue = false;

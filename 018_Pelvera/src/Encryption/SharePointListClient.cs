@@ -74,7 +74,7 @@ namespace Encryption
 			webServiceURL = webServiceUrl;
 
 			ats = globalDetails;
-			exporterCredentials = globalDetails.eCA40Z();
+			exporterCredentials = globalDetails.GetCredentials();
 
 			isConnect = false;
 			successfulWebServiceCall = false;
@@ -112,7 +112,7 @@ namespace Encryption
 			webServiceURL = webServiceUrl;
 
 			ats = globalDetails;
-			exporterCredentials = globalDetails.eCA40Z();
+			exporterCredentials = globalDetails.GetCredentials();
 			atr = sharePointVersion;
 
 			isConnect = false;
