@@ -195,7 +195,7 @@ End Namespace
 
 Namespace __n5cfafea905d0f6f37deb5ea0
 
-    Friend Delegate Function uD7kaZ(ByVal row As DataGridViewRow) As Integer
+    Friend Delegate Function AddRowDelegate(ByVal row As DataGridViewRow) As Integer
     Friend Delegate Sub at(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)
     Friend Delegate Sub au()
     Friend Delegate Function ax(ByVal columnName As String, ByVal headerText As String) As Integer

@@ -1562,7 +1562,7 @@ Partial Public Class ExportTaskPage
         If highlight Then row.DefaultCellStyle.ForeColor = Color.Red
         ' Rows.Add runs through grid.Invoke, so it executes on the grid's thread whichever thread
         ' calls. Invoke needs the grid's handle to exist.
-        grid.Invoke(New uD7kaZ(AddressOf grid.Rows.Add), New Object() {row})
+        grid.Invoke(New AddRowDelegate(AddressOf grid.Rows.Add), New Object() {row})
 
     End Sub
 
@@ -1584,7 +1584,7 @@ Partial Public Class ExportTaskPage
             row.Cells(index).Style.Font = New Font(grid.DefaultCellStyle.Font, FontStyle.Underline)
             row.Cells(index).Style.ForeColor = Color.Blue
         End If
-        grid.Invoke(New uD7kaZ(AddressOf grid.Rows.Add), New Object() {row})
+        grid.Invoke(New AddRowDelegate(AddressOf grid.Rows.Add), New Object() {row})
 
     End Sub
 
@@ -1610,7 +1610,7 @@ Partial Public Class ExportTaskPage
             grid.Invoke(New at(AddressOf grid.Rows.Insert), New Object() {index, row})
 
         Else
-            grid.Invoke(New uD7kaZ(AddressOf grid.Rows.Add), New Object() {row})
+            grid.Invoke(New AddRowDelegate(AddressOf grid.Rows.Add), New Object() {row})
         End If
 
     End Sub
