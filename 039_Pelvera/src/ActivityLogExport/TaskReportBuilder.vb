@@ -1379,7 +1379,7 @@ Namespace ActivityLogExport
                     ' throws, the section keeps only its header, the empty Catch discards the
                     ' error without logging, and the Finally still closes the section. A Nothing
                     ' or empty result also leaves just the header.
-                    Dim rowsSections() As DataRow = listRuleSettings.F9kMAZ(varTask.ItemOptions.ReferenceTemplateName)
+                    Dim rowsSections() As DataRow = listRuleSettings.GetMappings(varTask.ItemOptions.ReferenceTemplateName)
 
                     If rowsSections IsNot Nothing AndAlso rowsSections.Length > 0 Then
                         For Each section As DataRow In rowsSections

@@ -141,7 +141,7 @@ Namespace ReferenceSelection
         End Function
 
         ''' <summary>A template's rows.</summary>
-        Public Function F9kMAZ(ByVal templateName As String) As DataRow()
+        Public Function GetMappings(ByVal templateName As String) As DataRow()
             Return Mappings(templateName)
         End Function
 

@@ -8,7 +8,7 @@ Namespace AppHost
     Partial Public Class DataSourceHelper
 
         ''' <summary>The reference column template's (source, destination) rows; Nothing for a template that is not saved.</summary>
-        Public Function F9kMAZ(ByVal templateName As String) As DataRow()
+        Public Function GetMappings(ByVal templateName As String) As DataRow()
             Return New Pelvera.XPlica.DefaultReferenceMapping(False).Mappings(templateName)
         End Function
 

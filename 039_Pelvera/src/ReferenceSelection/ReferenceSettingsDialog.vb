@@ -342,7 +342,7 @@ Partial Public Class ReferenceSettingsDialog
             ' Rows from the previously shown template are removed so that switching templates does
             ' not mix entries.
             Me.templateTable.Clear()
-            rows = Me.ui6HsZ.F9kMAZ(Me.TemplateNameComboBox.Text)
+            rows = Me.ui6HsZ.GetMappings(Me.TemplateNameComboBox.Text)
 
             If rows.Length > 0 Then
                 Dim itemCount As Double = 0

@@ -409,7 +409,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     break;
                     case Pelvera.XPlica.Exporting.Model.ReferenceColumnOption.UseDefaultTemplate:
                     sTemplateManager = new __neb8e40d572004dcfc5f37f2a.__nfcef742321eb1bef4b3d6caf();
-                    sReferenceRows = sTemplateManager.F9kMAZ(sMigrationSettings.ItemOptions.ReferenceTemplateName);
+                    sReferenceRows = sTemplateManager.GetMappings(sMigrationSettings.ItemOptions.ReferenceTemplateName);
                     break;
                     case Pelvera.XPlica.Exporting.Model.ReferenceColumnOption.UseSpecificReference:
                     LoadReferenceXml(sMigrationSettings.__n315b2159367f9f04fd4e4ec3());
