@@ -99,7 +99,7 @@ namespace ListExport
                 //--------------------------------------------------------------
                 // Extract data from each search result item...
                 //--------------------------------------------------------------
-                __nb4d7df16034c50d179745818.FIT6qZ searchResult = (__nb4d7df16034c50d179745818.FIT6qZ)srchResult;
+                __nb4d7df16034c50d179745818.SearchResultParameters searchResult = (__nb4d7df16034c50d179745818.SearchResultParameters)srchResult;
                 // Any exception while handling one result is logged and not rethrown, so a single
                 // bad item does not end collection of the rest.
                 try

@@ -788,7 +788,7 @@ namespace Pelvera.SPListX.Exporting
             #region __nf0dd661e32956137fd58a1ea interface members
             public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 result)
             {
-                FIT6qZ collectResult = (FIT6qZ)result;
+                SearchResultParameters collectResult = (SearchResultParameters)result;
 
                 
                 try

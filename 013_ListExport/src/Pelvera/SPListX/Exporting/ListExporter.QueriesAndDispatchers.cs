@@ -663,7 +663,7 @@ namespace Pelvera.SPListX.Exporting
                 __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.ҹ(), bg.Һ(), System.DateTime.Now.ToString(bg.һ()));
                 // This cast is outside the try. A result of another type escapes OnCollect as an
                 // InvalidCastException.
-                var searchData = (__nb4d7df16034c50d179745818.FIT6qZ)result;
+                var searchData = (__nb4d7df16034c50d179745818.SearchResultParameters)result;
 
                 try
                 {
