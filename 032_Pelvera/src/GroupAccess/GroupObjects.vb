@@ -193,7 +193,7 @@ Namespace GroupAccess
 
                 Try
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                    service.Url = i.ServiceUrls.AwVhNZ(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
+                    service.Url = i.ServiceUrls.GetServiceUrl(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
                     service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
                     Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
@@ -278,7 +278,7 @@ Namespace GroupAccess
 
                     Try
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                        service.Url = i.ServiceUrls.AwVhNZ(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
+                        service.Url = i.ServiceUrls.GetServiceUrl(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
                         service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
                         Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
@@ -516,7 +516,7 @@ Namespace GroupAccess
 
                     Try
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                        service.Url = i.ServiceUrls.AwVhNZ(Me.b_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
+                        service.Url = i.ServiceUrls.GetServiceUrl(Me.b_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
                         service.Credentials = Me.b_SP_Context.oaEI1.Kvmqi
                         Me.b_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.b_SP_Context.hzy)
 
@@ -676,7 +676,7 @@ Namespace GroupAccess
                         siteUrl = Me.Context.iaz.hzy
                     End If
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                    service.Url = i.ServiceUrls.AwVhNZ(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
+                    service.Url = i.ServiceUrls.GetServiceUrl(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
                     service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
                     Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
 
@@ -732,7 +732,7 @@ Namespace GroupAccess
                         siteUrl = Me.Context.iaz.hzy
                     End If
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                    service.Url = i.ServiceUrls.AwVhNZ(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
+                    service.Url = i.ServiceUrls.GetServiceUrl(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
                     service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
                     Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
 
