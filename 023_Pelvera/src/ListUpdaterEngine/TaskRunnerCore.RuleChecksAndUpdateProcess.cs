@@ -708,11 +708,11 @@ namespace ListUpdaterEngine
                                 }
                                 else
                                 {
-                                    // gv is cleared first so JUpVEZ can set it. If it stays empty,
+                                    // gv is cleared first so CheckMetadataRules can set it. If it stays empty,
                                     // PrepareCustomMetadataRuleTableStructure runs as the fallback.
                                     gv = "";
                                     mu(gr);
-                                    JUpVEZ();
+                                    CheckMetadataRules();
                                     if (string.IsNullOrEmpty(gv))
                                     {
                                         PrepareCustomMetadataRuleTableStructure();

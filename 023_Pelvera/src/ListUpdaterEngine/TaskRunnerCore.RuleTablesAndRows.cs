@@ -305,7 +305,7 @@ namespace ListUpdaterEngine
         /// that have no InternalRule yet. Any mismatch sets umLokZ to false and adds a message to
         /// gv. Unlike kl, this always overwrites ga with the rebuilt text.
         /// </summary>
-        private void JUpVEZ()
+        private void CheckMetadataRules()
         {
             MetadataSubRules sr_temp;
             bool columnavail = false;

@@ -473,7 +473,7 @@ namespace ListUpdaterEngine
                                     if ((gp != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
-                                        // modes run JUpVEZ first and call PrepareCustomMetadataRuleTableStructure only when gt is
+                                        // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when gt is
                                         // still empty after it.
                                         if (ZLQ3L == a.y.ώ())
                                         {
@@ -485,7 +485,7 @@ namespace ListUpdaterEngine
                                         {
                                             gt = "";
                                             ir(gp);
-                                            JUpVEZ();
+                                            CheckMetadataRules();
                                             if (string.IsNullOrEmpty(gt) )
                                             {
                                                 PrepareCustomMetadataRuleTableStructure();
