@@ -11,7 +11,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Private EpQHT As ISearchCollectRequest
             Private adx As HttpRequestManager
-            Private OdhI7Z As QueryService
+            Private attachedSearchService As QueryService
             Private aee As XmlNodeList
             Private _countNode As XmlNode
             Private _totalAvailable As Long
@@ -129,8 +129,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me._retryCount = 0
                         Threading.Thread.Sleep(120000)
 
-                        ' CollectEnterpriseSearchResultCompleted is detached from OdhI7Z before aem runs.
-                        RemoveHandler Me.OdhI7Z.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
+                        ' CollectEnterpriseSearchResultCompleted is detached from attachedSearchService before aem runs.
+                        RemoveHandler Me.attachedSearchService.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                         Me.vedGhZ += 100
 
                         Me.ael += 1

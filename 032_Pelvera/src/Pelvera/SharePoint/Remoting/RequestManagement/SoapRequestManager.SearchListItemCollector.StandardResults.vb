@@ -84,7 +84,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 If isMatch Then
                                     Me._retryCount = 0
                                     Thread.Sleep(120000)
-                                    RemoveHandler Me.OdhI7Z.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
+                                    RemoveHandler Me.attachedSearchService.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                                     Me.vedGhZ = (Me.vedGhZ + 100)
                                     Me.ael = (Me.ael + 1)
 

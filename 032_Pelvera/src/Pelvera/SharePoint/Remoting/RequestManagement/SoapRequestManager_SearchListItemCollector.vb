@@ -101,7 +101,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' "X/_vti_bin/spsearch.asmx" below.
                     If collectRequest.SearchServiceType = Remoting.Search.SearchServiceType.EnterpriseSearch Then
                         Me.enterprisesearchService = New Pelvera.SharePoint.Remoting.EnterpriseSearchManagement.QueryService()
-                        Me.OdhI7Z = Me.enterprisesearchService
+                        Me.attachedSearchService = Me.enterprisesearchService
                         Me.enterprisesearchService.Url = collectRequest.Url & "/_vti_bin/search.asmx"
                         Me.enterprisesearchService.Credentials = Me.requestManager.Credentials
 
