@@ -150,7 +150,7 @@ Namespace ReferenceSelection
     Partial Public Class ReferenceSettingsDialog
 
         Private ppyWz As IRemoteSessionSource
-        Private ui6HsZ As TemplateCatalog
+        Private referenceTemplates As TemplateCatalog
         Private currentList As ListDataResult
         Private SWwCbZ As RemoteListResultWithFields
 

@@ -283,11 +283,11 @@ Partial Public Class ReferenceSettingsDialog
     Private Sub GetCommonReferenceColumnTemplates()
 
         ' A new catalog is created on each call, and the combo is rebuilt from it.
-        Me.ui6HsZ = New TemplateCatalog
+        Me.referenceTemplates = New TemplateCatalog
 
         Me.TemplateNameComboBox.Items.Clear()
         Dim currentTemplateName As String
-        For Each currentTemplateName In Me.ui6HsZ.__nad56baba6db5d957a6d1ec91()
+        For Each currentTemplateName In Me.referenceTemplates.__nad56baba6db5d957a6d1ec91()
             Me.TemplateNameComboBox.Items.Add(currentTemplateName)
         Next
 
@@ -342,7 +342,7 @@ Partial Public Class ReferenceSettingsDialog
             ' Rows from the previously shown template are removed so that switching templates does
             ' not mix entries.
             Me.templateTable.Clear()
-            rows = Me.ui6HsZ.GetMappings(Me.TemplateNameComboBox.Text)
+            rows = Me.referenceTemplates.GetMappings(Me.TemplateNameComboBox.Text)
 
             If rows.Length > 0 Then
                 Dim itemCount As Double = 0
