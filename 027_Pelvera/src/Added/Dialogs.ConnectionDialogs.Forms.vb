@@ -64,7 +64,7 @@ Namespace Dialogs
         Private Delegate Function AddItem(ByVal itemImage As Bitmap, ByVal sourcePath As String, ByVal destinationPath As String, ByVal check As Boolean, ByVal createTopLevelFolder As String, ByVal folderTraversalOption As String, ByVal type As String, ByRef contentSize As Long, ByVal listID As String, ByVal listTitle As String, ByVal personalSite As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As Boolean
 
         Private Structure FileIconInfo
-            Public SpTUEZ As IntPtr
+            Public hIcon As IntPtr
             Public iIcon As Integer
             Public dwAttributes As UInteger
             Public aoy As String
@@ -75,7 +75,7 @@ Namespace Dialogs
         ''' the system's; the type name of the file's extension ("TXT File"), or "File".</summary>
         Private Shared Function ane(ByVal path As String, ByVal attributes As Integer, ByRef info As FileIconInfo, ByVal size As Integer, ByVal flags As Integer) As Integer
             If (flags And &H100) <> 0 Then
-                info.SpTUEZ = ShellFileTypes.TypeIcon(path).Handle
+                info.hIcon = ShellFileTypes.TypeIcon(path).Handle
             End If
             info.aoz = ShellFileTypes.TypeName(path)
             Return 1

@@ -1097,8 +1097,8 @@ Public Class FileBrowserForm
             result = ane(filePath, 128, info, System.Runtime.InteropServices.Marshal.SizeOf(info), 273)
             ' The icon is cloned before anf is called with the handle, so the returned icon does
             ' not depend on that handle.
-            icon = System.Drawing.Icon.FromHandle(info.SpTUEZ).Clone
-            anf(info.SpTUEZ)
+            icon = System.Drawing.Icon.FromHandle(info.hIcon).Clone
+            anf(info.hIcon)
         Catch ex As Exception
             ' On failure Nothing is returned, and AddFileIcon then stores a default icon.
             icon = Nothing
