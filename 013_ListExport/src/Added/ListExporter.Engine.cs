@@ -393,7 +393,7 @@ namespace ExportModel
         }
 
         /// <summary>Sets how the manager reaches the server.</summary>
-        public void Hhb6wZ(ConnectionType connectionType)
+        public void SetConnectionType(ConnectionType connectionType)
         {
             manager.ConnectionType = connectionType;
         }

@@ -815,7 +815,7 @@ namespace ListExport
             {
                 requestManager = new ExportRequests.RequestManager(qu,
                     rb(), qw, ExportSettings.SourceSite.Provider, OVau3Z);
-                requestManager.Hhb6wZ(ConnectionType.REMOTING);
+                requestManager.SetConnectionType(ConnectionType.REMOTING);
                 var mes = string.Empty;
                 searchClient = requestManager.__nf0aee4889e3db025d72c081c(siteUrl,
                     ref mes);

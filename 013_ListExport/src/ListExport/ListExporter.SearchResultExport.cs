@@ -69,7 +69,7 @@ namespace ListExport
 
                             this.pv.hd = new ExportModel.RemoteClientFactory(this.pv.ck, this.pv.cn(), this.pv.cm, this.pv.he.SourceSite.Provider, this.pv.OVau3Z);
                             // The factory must be configured before FetchRemoteObject uses it.
-                            this.pv.hd.Hhb6wZ(ConnectionType.ADO);
+                            this.pv.hd.SetConnectionType(ConnectionType.ADO);
 
                             remoteListObject = this.pv.FetchRemoteObject(this.pv.searchResultUrl, this.pv.hd, ref objectType);
 

@@ -395,7 +395,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 this.hv = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(gf, gi(), gh, hw.SourceSite.Provider, OVau3Z);
-                this.hv.Hhb6wZ(ConnectionType.COM);
+                this.hv.SetConnectionType(ConnectionType.COM);
                 System.String errorMsg = String.Empty;
                 jw = hv.__nf0aee4889e3db025d72c081c(webUrl, ref errorMsg, null);
                 if (jw != null)
