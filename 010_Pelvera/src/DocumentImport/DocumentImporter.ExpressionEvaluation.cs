@@ -370,7 +370,7 @@ namespace DocumentImport
                 DateTime dtTime = DateTime.Now;
                 string strTimeValue = dr[ResourceStrings.bvg()].ToString();
                 string strDatePart = AppConfig2.DateFormats.dbh;
-                string strTimePart = AppConfig2.DateFormats.EcG1CZ;
+                string strTimePart = AppConfig2.DateFormats.TimeFormat;
                 // Set before any property is read so that file creation and write times come back
                 // with their time part and can be parsed for TimeOfDay.
                 isDateTime = true;

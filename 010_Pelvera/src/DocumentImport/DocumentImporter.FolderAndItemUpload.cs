@@ -143,7 +143,7 @@ namespace DocumentImport {
             // The item must be built before the log fields are set, because fa takes its display
             // URL.
             folderItem = AppConfig.UserResolver.Ifpm9(targetFolderPath);
-            folderItem.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.EcG1CZ);
+            folderItem.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.TimeFormat);
             folderItem.UserIdQueryType = AppConfig2.DateFormats.NR9L9Z;
             ey = Resources.ResourceStrings.con();
             ez = Resources.ResourceStrings.coo();
@@ -606,7 +606,7 @@ namespace DocumentImport {
                                         }
                                     }
                                 }
-                                remoteFile.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.EcG1CZ);
+                                remoteFile.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.TimeFormat);
                                 remoteFile.UserIdQuery = AppConfig2.DateFormats.NR9L9Z;
                                 fy = true;
                                 // ImportFile sets the per-file status itself. A log row is written

@@ -548,7 +548,7 @@ Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Imp
 			if(FormatSource.cwk != null)
 				{
 		DateFormat=FormatSource.cwk.csq;
-	TimeFormat=FormatSource.cwk.EcG1CZ;
+	TimeFormat=FormatSource.cwk.TimeFormat;
 				}
 			foreach(SharedControls.TextSegment segment in SharedControls.TextSplitter.S3kjO(source))
 				{
