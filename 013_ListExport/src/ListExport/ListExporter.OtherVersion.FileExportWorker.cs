@@ -621,7 +621,7 @@ namespace ListExport
                             List<string> columnNames = new List<string>() { ExportStrings.м(), ExportStrings.н(), ExportStrings.о() };
 
                             // create an new metadata column for the 'source path'
-                            xe.ESVwgZ = xe.MetadataFileWriter.AddColumn(ExportStrings.м(), ExportStrings.п(), true);
+                            xe.SourcePathColumn = xe.MetadataFileWriter.AddColumn(ExportStrings.м(), ExportStrings.п(), true);
 
                             // check if the exporting actions has configured to download physical file
                             if (xe.ExportSettings.FileOptions.ExportPhysicalFile)
@@ -657,7 +657,7 @@ namespace ListExport
                 {
                     // Values are written in header order: source, target, one empty value, created
                     // date, modified date. Then the row is committed.
-                    xe.MetadataFileWriter.SetValue(xe.ESVwgZ, sourcePath);
+                    xe.MetadataFileWriter.SetValue(xe.SourcePathColumn, sourcePath);
                     xe.MetadataFileWriter.SetValue(xe.KnaehZ, targetPath);
                     xe.MetadataFileWriter.__na6d1418037554e03621158fd(null, false);
                     xe.MetadataFileWriter.ButXn(createdDate, false);

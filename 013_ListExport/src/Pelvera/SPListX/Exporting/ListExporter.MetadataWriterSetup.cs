@@ -79,7 +79,7 @@ namespace Pelvera.SPListX.Exporting
 						if (st.MetadataFileWriter != null)
 						{
 							List<string> lstMetadataHeaders = new List<string>() { bg.afa(), bg.afb(), bg.afc() };
-							st.ESVwgZ = st.MetadataFileWriter.AddColumn(bg.afa(), bg.afd(), true);
+							st.SourcePathColumn = st.MetadataFileWriter.AddColumn(bg.afa(), bg.afd(), true);
 							if (st.hw.FileOptions.ExportPhysicalFile)
 							{
 								lstMetadataHeaders.Insert(1, bg.afe());
@@ -111,7 +111,7 @@ namespace Pelvera.SPListX.Exporting
 				{
 					// Values go to the columns registered in PrepareMetadataExporter, so KnaehZ is
 					// only set when physical files are exported.
-					st.MetadataFileWriter.SetValue(st.ESVwgZ, numParam1);
+					st.MetadataFileWriter.SetValue(st.SourcePathColumn, numParam1);
 					st.MetadataFileWriter.SetValue(st.KnaehZ, numParam2);
 					st.MetadataFileWriter.__na6d1418037554e03621158fd();
 					st.MetadataFileWriter.ButXn(strParam1);
