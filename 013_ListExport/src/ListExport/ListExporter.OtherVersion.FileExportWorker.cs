@@ -628,7 +628,7 @@ namespace ListExport
                             {
                                 // create a new metadata column for the 'target path'
                                 columnNames.Insert(1, ExportStrings.р());
-                                xe.KnaehZ = xe.MetadataFileWriter.AddColumn(ExportStrings.р(), ExportStrings.п(), true);
+                                xe.TargetPathColumn = xe.MetadataFileWriter.AddColumn(ExportStrings.р(), ExportStrings.п(), true);
                             }
 
                             // The header column order set here must match the order in which
@@ -658,7 +658,7 @@ namespace ListExport
                     // Values are written in header order: source, target, one empty value, created
                     // date, modified date. Then the row is committed.
                     xe.MetadataFileWriter.SetValue(xe.SourcePathColumn, sourcePath);
-                    xe.MetadataFileWriter.SetValue(xe.KnaehZ, targetPath);
+                    xe.MetadataFileWriter.SetValue(xe.TargetPathColumn, targetPath);
                     xe.MetadataFileWriter.__na6d1418037554e03621158fd(null, false);
                     xe.MetadataFileWriter.ButXn(createdDate, false);
                     xe.MetadataFileWriter.ButXn(modifiedDate, false);

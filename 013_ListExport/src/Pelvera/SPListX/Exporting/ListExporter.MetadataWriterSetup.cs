@@ -83,7 +83,7 @@ namespace Pelvera.SPListX.Exporting
 							if (st.hw.FileOptions.ExportPhysicalFile)
 							{
 								lstMetadataHeaders.Insert(1, bg.afe());
-								st.KnaehZ = st.MetadataFileWriter.AddColumn(bg.afe(), bg.afd(), true);
+								st.TargetPathColumn = st.MetadataFileWriter.AddColumn(bg.afe(), bg.afd(), true);
 							}
 							st.MetadataFileWriter.FBTW2Z = lstMetadataHeaders;
 							st.MetadataFileWriter.B9bLt(null);
@@ -109,10 +109,10 @@ namespace Pelvera.SPListX.Exporting
 			{
 				try
 				{
-					// Values go to the columns registered in PrepareMetadataExporter, so KnaehZ is
+					// Values go to the columns registered in PrepareMetadataExporter, so TargetPathColumn is
 					// only set when physical files are exported.
 					st.MetadataFileWriter.SetValue(st.SourcePathColumn, numParam1);
-					st.MetadataFileWriter.SetValue(st.KnaehZ, numParam2);
+					st.MetadataFileWriter.SetValue(st.TargetPathColumn, numParam2);
 					st.MetadataFileWriter.__na6d1418037554e03621158fd();
 					st.MetadataFileWriter.ButXn(strParam1);
 					st.MetadataFileWriter.ButXn(strParam2);
