@@ -29,7 +29,7 @@ Namespace ExportWizard
 
     ''' <summary>The designer's components container, which the credentials page's designer disposes but does not declare.</summary>
     Partial Friend Class CredentialsPage
-        Private yvjqFZ As System.ComponentModel.IContainer
+        Private components As System.ComponentModel.IContainer
     End Class
 
 End Namespace
