@@ -659,7 +659,7 @@ namespace BdcFields {
         /// </summary>
         public ResolverSession ResolverState {
             get {
-                return x0TIkZ;
+                return resolverSession;
             }
         }
 
@@ -883,7 +883,7 @@ namespace BdcFields {
         }
 
         internal void SetResolverState(ResolverSession session) {
-            x0TIkZ = session;
+            resolverSession = session;
         }
         #endregion
         #region Internal Class

@@ -118,7 +118,7 @@ namespace BdcFields
     public partial class BdcField
     {
         /// <summary>The term session the column's values are resolved in (ResolverState, SetResolverState).</summary>
-        private ResolverSession x0TIkZ;
+        private ResolverSession resolverSession;
     }
 }
 
