@@ -30,7 +30,7 @@ namespace App.Importing
     public partial class FolderQuery
     {
         private ContentItem sm;
-        private Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption v7lf2Z;
+        private Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption traversal;
         private DocumentExporter.FolderOption sn;
     }
 }

@@ -107,8 +107,8 @@ namespace App.Importing
         /// </summary>
         public Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption Traversal
         {
-            get { return v7lf2Z; }
-            set { v7lf2Z = value; }
+            get { return traversal; }
+            set { traversal = value; }
         }
         public DocumentExporter.FolderOption FolderMode
         {
