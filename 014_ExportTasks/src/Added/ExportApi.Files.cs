@@ -322,7 +322,7 @@ namespace ExportApi
         public Task<TimeZoneInfo> b3xyB() => Task.FromResult<TimeZoneInfo>(null);
 
         /// <summary>The name of the web's time zone (its regional settings).</summary>
-        public async Task<string> nhBibZ()
+        public async Task<string> GetTimeZoneName()
         {
             System.Xml.XPath.XPathDocument document = await Web.Context.GetDocumentAsyncWithRetry(Web.ServerRelativeUrl.TrimEnd('/') + "/_api/web/RegionalSettings/TimeZone");
             return document?.CreateNavigator().SelectSingleNode("//d:Description", SPClaimsContext.DefaultNamespaces)?.Value ?? string.Empty;

@@ -538,7 +538,7 @@ namespace ExportTasks
 				// ignoring case. With no match the date is written unconverted.
 				if (timeZone == null)
 				{
-					string timeZoneName = await session.GetList().GetWeb().nhBibZ();
+					string timeZoneName = await session.GetList().GetWeb().GetTimeZoneName();
 					System.Collections.ObjectModel.ReadOnlyCollection<TimeZoneInfo> systemTimeZones = TimeZoneInfo.GetSystemTimeZones();
 					if (!string.IsNullOrWhiteSpace(timeZoneName))
 					{
@@ -637,7 +637,7 @@ namespace ExportTasks
 										var timeZone = await session.GetList().GetWeb().b3xyB();
 
 										#region "-- Conversion FileModified Time To UTC Time --"
-										var timeZoneName = await session.GetList().GetWeb().nhBibZ();
+										var timeZoneName = await session.GetList().GetWeb().GetTimeZoneName();
 
 										record.FolderName = MetadataResolver.Create(fieldKey, fieldVersion.Attributes[fieldAttribute].Value, timeZoneId, timeZone,
 											timeZoneName, exporter.IdByTitle, exporter.ItemsById, exportTask.LogId).Resolve();
