@@ -19,7 +19,7 @@ namespace App.Importing
         private List<CacheKey> aeg, systemMetadataFields, unmappedItems;
         private Dictionary<string, CacheKey> aep, aer;
         private Dictionary<CacheKey, StringCollection> aeq;
-        private Dictionary<CacheKey, CacheKey> irKOQZ;
+        private Dictionary<CacheKey, CacheKey> itemLinks;
         private CacheKey aee, sdTYiZ, aef;
     }
 

@@ -105,7 +105,7 @@ namespace App.Importing
 
                 systemMetadataFields = new List<CacheKey>();
 
-                irKOQZ = new Dictionary<CacheKey, CacheKey>();
+                itemLinks = new Dictionary<CacheKey, CacheKey>();
 
                 processedNames = new System.Collections.Generic.List<string>();
 
@@ -1631,7 +1631,7 @@ namespace App.Importing
         /// </summary>
         public CacheKey CategoryItem { get { return aef; } }
 
-        public Dictionary<CacheKey, CacheKey> ItemLinks { get { return irKOQZ; } }
+        public Dictionary<CacheKey, CacheKey> ItemLinks { get { return itemLinks; } }
 
         public Dictionary<CacheKey, string> ItemLabels { get { return aes; } }
 
