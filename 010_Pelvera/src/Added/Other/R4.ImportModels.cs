@@ -1,7 +1,7 @@
 // What App.Models' MetadataImportSet and ImportJob and MetadataImport's ExportJob and ImportDocument call and the first
 // commit does not hold: the source loader's title and save (Export.Data.MetadataWriter, which MetadataImportSet
 // creates for a working mode as Export.Data's FileSystemFolderImport.InitializeWriter does), the project's data writer
-// (MetadataImport.DataWriter) and the stored text of a column mapping's type (DocKIT's MappingSettings.fHFpMZ).
+// (MetadataImport.DataWriter) and the stored text of a column mapping's type (DocKIT's MappingSettings.GetOptionText).
 using System.Collections.Generic;
 using System.IO;
 using Pelvera.DocKIT.Controls;
@@ -102,7 +102,7 @@ namespace App.Models
             /// same meaning that ImportJob.ConvertMetadataOption reads back (source column, default value, custom); a type
             /// already stored as option text (ImportJob.BuildColumnMapping keeps it as it is) stays as it is.
             /// </summary>
-            public static string fHFpMZ(string type)
+            public static string GetOptionText(string type)
             {
                 if (type == TaskConstants.METADATA)
                 {

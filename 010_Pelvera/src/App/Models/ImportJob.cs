@@ -1490,7 +1490,7 @@ namespace App.Models
                     {
                         // A column that fails is logged and skipped. The method still returns
                         // true.
-                        SourceSettings.FieldMappings.fg(MappingSettings.fHFpMZ(column.type), column.Source, column.Destination, column.DefaultValue);
+                        SourceSettings.FieldMappings.fg(MappingSettings.GetOptionText(column.type), column.Source, column.Destination, column.DefaultValue);
                     }
                     catch (Exception ex)
                     {
