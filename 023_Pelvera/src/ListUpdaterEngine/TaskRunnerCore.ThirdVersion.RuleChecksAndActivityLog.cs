@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                 }
 
                 // The file is overwritten, not appended, and written as UTF-16. The header has
-                // eight columns, in the same order as the values written in ZmeCY and YvqDpZ.
+                // eight columns, in the same order as the values written in ZmeCY and WriteFailureFileRow.
                 gj = new StreamWriter(taskLogFolder + u.wx(), false, Encoding.Unicode);
                 gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
                             + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
@@ -601,7 +601,7 @@ namespace ListUpdaterEngine
                         failedCount++;
                         taskErrorCount++;
 
-                        YvqDpZ();
+                        WriteFailureFileRow();
 
                         lw();
 
@@ -629,7 +629,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Writes the result of the current item to the failure file
         /// </summary>
-        private void YvqDpZ()
+        private void WriteFailureFileRow()
         {
             try
             {
