@@ -255,7 +255,7 @@ Namespace c
         Public dyt As Boolean
         Public dyv As RemoteObjectType
         Public SPBD7 As Object
-        Public Yij0oZ As UpdatingTaskSettings
+        Public TaskSettings As UpdatingTaskSettings
         Public dyp As RemoteSite
         Public dyq As ICredentials
         Public s3WBlZ As Boolean
@@ -316,7 +316,7 @@ Namespace c
                 If SiteTree.SelectedNode Is Nothing OrElse dyp Is Nothing Then
                     e.Cancel = True
                 Else
-                    Yij0oZ.DestinationSite.TargetLibraryUrl = CStr(SiteTree.SelectedNode.Tag)
+                    TaskSettings.DestinationSite.TargetLibraryUrl = CStr(SiteTree.SelectedNode.Tag)
                     dyr = dyp.__n35486bd99d56c30be7b46863()
                 End If
             End If

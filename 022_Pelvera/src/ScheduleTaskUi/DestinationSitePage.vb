@@ -520,7 +520,7 @@ Public Class DestinationSitePage
     Private Sub ShowBrowseDialog()
 
         Try
-            Me.browseDialog.Yij0oZ = Me.settings
+            Me.browseDialog.TaskSettings = Me.settings
             Me.browseDialog.dyp = Me.remoteSite
             Me.browseDialog.dyq = Me.credentials
             Me.browseDialog.s3WBlZ = Me.IsDirty
