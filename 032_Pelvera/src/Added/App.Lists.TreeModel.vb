@@ -189,7 +189,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Public Sub New(ByVal title As String, ByVal url As String, ByVal location As String, ByVal storage As Long, ByVal total As Integer, ByVal traversed As Integer, ByVal pageCount As Integer)
             ghR9EZ = title
             iye = url
-            VZR1fZ = location
+            Location = location
             ReBTH = storage
             iyf = total
             iyg = traversed
@@ -198,7 +198,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Public ReadOnly Property ghR9EZ As String
         Public ReadOnly Property iye As String
-        Public ReadOnly Property VZR1fZ As String
+        Public ReadOnly Property Location As String
         Public ReadOnly Property ReBTH As Long
         Public ReadOnly Property iyf As Integer
         Public ReadOnly Property iyg As Integer

@@ -1493,7 +1493,7 @@ Namespace App.Lists
                     _name = pagingResult.ghR9EZ
                     _siteUrl = pagingResult.iye
                     _displayTitle = _name
-                    _location = pagingResult.VZR1fZ
+                    _location = pagingResult.Location
                     _storageSize = CStr(pagingResult.ReBTH)
                     ' Runs on the tree's thread through Invoke. A zero iyf keeps the total already
                     ' known instead of overwriting it with 0.
