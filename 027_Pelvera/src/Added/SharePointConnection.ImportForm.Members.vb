@@ -165,7 +165,7 @@ Namespace __n4048d5bc801d08858d6bc65e
         Public Sub __n8c7fdb8f4a50d07b6c9a31e4(ByVal value As SPListView)
             SubView = value
         End Sub
-        Public Sub L5Uc6Z(ByVal value As Boolean)
+        Public Sub SetUsePortalAreaHierarchy(ByVal value As Boolean)
             UsePortalAreaHierarchy = value
         End Sub
         Public Sub wEZHe(ByVal value As Guid)

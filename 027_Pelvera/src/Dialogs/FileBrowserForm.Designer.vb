@@ -585,7 +585,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.Sorted = True
         Me.RemoteTree.__n8c7fdb8f4a50d07b6c9a31e4(Nothing)
         Me.RemoteTree.TabIndex = 1
-        Me.RemoteTree.L5Uc6Z(True)
+        Me.RemoteTree.SetUsePortalAreaHierarchy(True)
         Me.RemoteTree.wEZHe(New System.Guid(Strings2.dek()))
         Me.RemoteTree.__n92d17b2c42917ee9d4c95b4a(Nothing)
         '

@@ -570,7 +570,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.Sorted = True
         Me.DestinationTreeView.__n8c7fdb8f4a50d07b6c9a31e4(Nothing)
         Me.DestinationTreeView.TabIndex = 1
-        Me.DestinationTreeView.L5Uc6Z(True)
+        Me.DestinationTreeView.SetUsePortalAreaHierarchy(True)
         Me.DestinationTreeView.wEZHe(New System.Guid(TaskWizard.UiText.gpc()))
         Me.DestinationTreeView.__n92d17b2c42917ee9d4c95b4a(Nothing)
         '
