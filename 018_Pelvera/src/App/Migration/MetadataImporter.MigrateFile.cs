@@ -650,11 +650,11 @@ namespace App.Migration
                             PendingOperation pending =
                                 new PendingOperation(ea, objectName, targetName, eh, defaultApprovalState, eg, kc,
                                 ResultRemarks, tZAXpZ);
-                            Kw9uNZ.Add(pending);
+                            pendingOperations.Add(pending);
                             kc = string.Empty;
                         }
 
-                        foreach (PendingOperation operation in Kw9uNZ)
+                        foreach (PendingOperation operation in pendingOperations)
                         {
                             ea = operation.YL42p;
                             objectName = operation.dym;
@@ -696,7 +696,7 @@ namespace App.Migration
                         PendingOperation pendingOperation =
                             new PendingOperation(ea, objectName, targetName, eh, defaultApprovalState, eg, kc,
                             ResultRemarks, tZAXpZ);
-                        Kw9uNZ.Add(pendingOperation);
+                        pendingOperations.Add(pendingOperation);
                         kc = string.Empty;
                     }
                 }
