@@ -337,7 +337,7 @@ namespace ExportApi
         public Task<bool> __n4fa81ef9ed39e17295426489() => Target.IsUnique;
 
         /// <summary>The item's sharing links (by kind), read through the client object model.</summary>
-        public Dictionary<string, string> Aqp8aZ() => Target.GetSharingLinks();
+        public Dictionary<string, string> GetSharingLinks() => Target.GetSharingLinks();
 
         /// <summary>The values of the given columns of the item.</summary>
         public async Task<Dictionary<ExportContext2, FieldCellValue>> __nb96cb649dcce06cb98d193f3(List<ExportContext2> columns)

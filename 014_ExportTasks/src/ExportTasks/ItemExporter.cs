@@ -183,7 +183,7 @@ namespace ExportTasks
 								// Fetched once and reused for every later version of the item.
 								if(siteProperties == null)
 								{
-									siteProperties = this.session.Aqp8aZ();
+									siteProperties = this.session.GetSharingLinks();
 								}
 
 								fields.Add(StringTable.ReadText353(), (this.siteProperties.ContainsKey(StringTable.DecodeAt20972Len12()) ? this.siteProperties[StringTable.DecodeAt20972Len12()] : ""));
@@ -970,7 +970,7 @@ namespace ExportTasks
 
 				if (this.version.__nb51a80b70327edd44be69cbd() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
 				{
-					siteProperties = this.session.Aqp8aZ();
+					siteProperties = this.session.GetSharingLinks();
 					fields.Add(StringTable.ReadText353(), (this.siteProperties.ContainsKey(StringTable.DecodeAt20972Len12()) ? this.siteProperties[StringTable.DecodeAt20972Len12()] : ""));
 					fields.Add(StringTable.ReadText354(), (this.siteProperties.ContainsKey(StringTable.DecodeAt19894Len32()) ? this.siteProperties[StringTable.DecodeAt19894Len32()] : ""));
 					fields.Add(StringTable.ReadText355(), (this.siteProperties.ContainsKey(StringTable.DecodeAt18120Len32()) ? this.siteProperties[StringTable.DecodeAt18120Len32()] : ""));
