@@ -485,7 +485,7 @@ namespace DocumentImport
                 context = e;
                 itemId = context.dne;
                 session = context.SPBD7;
-                fileSize = context.dOwsGZ;
+                fileSize = context.FileSizeKb;
                 itemName = context.dna;
                 filePath = context.dnd;
                 fileItem = session as FileItem;
@@ -558,7 +558,7 @@ namespace DocumentImport
                     else
                     {
                         WriteMainEntry(outcome.dmw);
-                        RecordItemWithSize(itemId, parentSet.__na125081a0ea7a5c88b26f709(),e.dOwsGZ); 
+                        RecordItemWithSize(itemId, parentSet.__na125081a0ea7a5c88b26f709(),e.FileSizeKb); 
                     }
                 }
             }

@@ -274,7 +274,7 @@ namespace DocumentImport
                         context.dne = jobIndex;
                         context.SPBD7 = fileItem;
                         context.dng = record;
-                        context.dOwsGZ = fileSizeKb;
+                        context.FileSizeKb = fileSizeKb;
                         context.Vw6CRZ = fields;
                         context.dnf = mqB4C;
                         context.mmwsJZ = parentSource;
