@@ -825,7 +825,7 @@ namespace ListExport
                 {
                     if (searchClient.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP_2007)
                     {
-                        clientContext = searchClient.IMiGnZ();
+                        clientContext = searchClient.GetSearchService();
                         if ((clientContext != null))
                         {
                             // A service reporting Query is switched to Keyword when the settings

@@ -402,7 +402,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     if (jw.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP2007)
                     {
-                        this.ju = jw.IMiGnZ();
+                        this.ju = jw.GetSearchService();
                         if (ju != null)
                         {
                             if (this.ju.__ne4e49f9f48beede450bd055a() == SearchServiceType.FAST
