@@ -840,7 +840,7 @@ namespace ListExport
                             {
                                 SearchType = SearchServiceType.Query;
                                 ruleItems = clientContext.__n7ed5691269936f9d224384a6();
-                                scopeItems = clientContext.Vfd1ZZ();
+                                scopeItems = clientContext.GetScopes();
                             }
                             else if (clientContext.__ne4e49f9f48beede450bd055a() == SearchServiceType.Search)
                             {
@@ -854,7 +854,7 @@ namespace ListExport
                                 try
                                 {
                                     ruleItems = clientContext.__n7ed5691269936f9d224384a6();
-                                    scopeItems = clientContext.Vfd1ZZ();
+                                    scopeItems = clientContext.GetScopes();
 
                                     Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.ach(), a.ExportStrings.ayb(), scopeItems.__nf39aa3e85a3b7f8f08a00fcd().ToString(), ruleItems.__nf39aa3e85a3b7f8f08a00fcd().ToString());
                                 }

@@ -272,7 +272,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 urlString = SearchServiceType.OSSSearch;
                                 managedProperties = searchService.__n7ed5691269936f9d224384a6();
-                                searchScopes = searchService.Vfd1ZZ();
+                                searchScopes = searchService.GetScopes();
                             }
                             else if (searchService.__ne4e49f9f48beede450bd055a() == SearchServiceType.FASTSearch)
                             {

@@ -416,7 +416,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 searchServiceType = SearchServiceType.FAST;
                                 this.js = ju.__n7ed5691269936f9d224384a6();
-                                this.scopeDisplayGroups = ju.Vfd1ZZ();
+                                this.scopeDisplayGroups = ju.GetScopes();
                             }
                             else if (ju.__ne4e49f9f48beede450bd055a() == SearchServiceType.STSADM)
                             {
@@ -430,7 +430,7 @@ namespace Pelvera.SPListX.Exporting
                                     // Failing to load the metadata or scopes is ignored on purpose
                                     // here, so the search can go on without them.
                                     this.js = ju.__n7ed5691269936f9d224384a6();
-                                    this.scopeDisplayGroups = ju.Vfd1ZZ();
+                                    this.scopeDisplayGroups = ju.GetScopes();
                                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                                         bg.ama(), bg.ant(), new object[] { this.scopeDisplayGroups.__nf39aa3e85a3b7f8f08a00fcd().ToString(), this.js.__nf39aa3e85a3b7f8f08a00fcd().ToString() });
                                 }
