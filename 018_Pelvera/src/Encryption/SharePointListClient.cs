@@ -588,7 +588,7 @@ namespace Encryption
 						{
 							fieldsList = new List<string>();
 
-							foreach (ColumnDefinition cd in viewDetail.P4eYRZ())
+							foreach (ColumnDefinition cd in viewDetail.GetViewFields())
 							{
 								fieldsList.Add(cd.GetInternalName());
 							}
@@ -673,7 +673,7 @@ namespace Encryption
 						{
 							fieldsList = new List<string>();
 
-							foreach (ColumnDefinition cd in viewDetail.P4eYRZ())
+							foreach (ColumnDefinition cd in viewDetail.GetViewFields())
 							{
 								fieldsList.Add(cd.GetInternalName());
 							}

@@ -102,7 +102,7 @@ namespace Pelvera.SPListX.Exporting
                             viewName = view.BYp5WZ();
                             var viewColumns = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in view.P4eYRZ())
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in view.GetViewFields())
                             {
                                 {
                                     viewColumns.Add(column);

@@ -684,7 +684,7 @@ namespace Pelvera.SPListX.Exporting
                     viewScope.Bmtde = eView.BYp5WZ();
                     List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> viewFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in eView.P4eYRZ())
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in eView.GetViewFields())
                     {
                         viewFields.Add(field);
                         // A field key that appears more than once keeps its first entry in gb.
