@@ -269,7 +269,7 @@ namespace ListUpdaterEngine
             return true;
         }
 
-        internal override bool FTcjlZ()
+        internal override bool BeginUpdateProcess()
         {
             // The mapping settings are rebuilt on every call, so any earlier mapping is replaced.
             hd = Pelvera.DocKIT.Controls.MappingSettings.__n7c6805c69d6f2747d1d935f8("");
@@ -337,7 +337,7 @@ namespace ListUpdaterEngine
             string parentListItemFolderPath = string.Empty;
             string message = string.Empty;
 
-            if (__n5c1e09783da1c7be7dfb7583() && FTcjlZ())
+            if (__n5c1e09783da1c7be7dfb7583() && BeginUpdateProcess())
             {
                 for (int rowIndex = 0; rowIndex < kf; rowIndex++)
                 {
