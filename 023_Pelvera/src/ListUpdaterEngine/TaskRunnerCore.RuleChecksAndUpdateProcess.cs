@@ -941,8 +941,8 @@ namespace ListUpdaterEngine
                 }
             }
 
-            // gkzB2Z runs even when initialisation fails and no row is processed.
-            gkzB2Z();
+            // EndUpdateProcess runs even when initialisation fails and no row is processed.
+            EndUpdateProcess();
         }
 
         /// <summary>

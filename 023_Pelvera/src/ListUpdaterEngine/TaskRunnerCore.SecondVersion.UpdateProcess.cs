@@ -19,7 +19,7 @@ namespace ListUpdaterEngine
         /// Runs every data row against the destination, one row at a time. Each row is read, its
         /// action and folder options are worked out, the site is reopened only when the row's path
         /// leaves the last site, and then the target object is processed. The loop runs only when
-        /// both checks in the opening condition pass. gkzB2Z is called once at the end, even when
+        /// both checks in the opening condition pass. EndUpdateProcess is called once at the end, even when
         /// no row ran.
         /// </summary>
         internal override void __nd4f19ef5d6c4534da34a22ef()
@@ -724,7 +724,7 @@ namespace ListUpdaterEngine
                      }   
                 }
             }
-            gkzB2Z();
+            EndUpdateProcess();
         }
         
         #region  Utility  Methods
