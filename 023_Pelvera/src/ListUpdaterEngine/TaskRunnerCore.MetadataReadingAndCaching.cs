@@ -246,13 +246,13 @@ namespace ListUpdaterEngine
                         document.WUPQ8(gn.Lookup.DateFormat);
                         document.__ne2304aa79d13676e3e48afbd(gn.Lookup.TimeFormat);
                         __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489 xConverter = new __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489();
-                        document.dQdCCZ(xConverter.YI8x8Z());
+                        document.SetDefaultTaxonomyFetchCount(xConverter.YI8x8Z());
                         bay = xConverter.__n75f75c089f39007b2e097d60();
                     }
                     catch (System.Exception Ex)
                     {
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ή(), b.y.anq(), fileName, reader.__n35486bd99d56c30be7b46863(), Ex.Message);
-                        document.dQdCCZ(100);
+                        document.SetDefaultTaxonomyFetchCount(100);
                         bay = true;
                     }
                     try

@@ -173,7 +173,7 @@ namespace ListUpdaterEngine
                         {
                             listObject.xv51Z(fl.Metadata.AllowFillInSettings);
                             __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489 bvc = new __nd696e69bc17857f94b8e2375.__nab983142ae4e1a9793ac2489();
-                            listObject.dQdCCZ(bvc.YI8x8Z());
+                            listObject.SetDefaultTaxonomyFetchCount(bvc.YI8x8Z());
                             awk = bvc.__n75f75c089f39007b2e097d60();
                         }
                         catch (System.Exception ex)
@@ -184,7 +184,7 @@ namespace ListUpdaterEngine
                                u.act(), listUrl, site.__n35486bd99d56c30be7b46863(), ex.Message);
                             // If the batch setting cannot be applied, the list falls back to 100
                             // and awk is forced to true, so processing can continue.
-                            listObject.dQdCCZ(100);
+                            listObject.SetDefaultTaxonomyFetchCount(100);
                             awk = true;
                         }
 
