@@ -510,10 +510,10 @@ namespace ListUpdaterEngine
                                         gz = ItemActionOptions.Delete;
                                         break;
                                     // When the configured action is not mapped, the action falls
-                                    // back to the base action type from VMq8UZ.
+                                    // back to the base action type from GetActionType.
                                     default:
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqw());
-                                        switch (gn.VMq8UZ())
+                                        switch (gn.GetActionType())
                                         {
                                             case BaseActionType.Update:
                                                 gz = ItemActionOptions.Update;

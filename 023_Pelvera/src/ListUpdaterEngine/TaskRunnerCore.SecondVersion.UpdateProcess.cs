@@ -256,7 +256,7 @@ namespace ListUpdaterEngine
                                                 // ones, the common Action property decides instead.
                                                 // Continue becomes Update and Delete becomes Delete.
                                                 // Anything else gives None.
-                                                switch (gl.VMq8UZ())
+                                                switch (gl.GetActionType())
                                                 {
                                                     case BaseActionType.Continue :
                                                         gx = ItemActionOptions.Update;
