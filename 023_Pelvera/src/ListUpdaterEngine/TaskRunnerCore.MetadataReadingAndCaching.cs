@@ -352,7 +352,7 @@ namespace ListUpdaterEngine
                     }
                 }
                 // gs is rebuilt from the current mappings and is processed right away.
-                gs = new eVnf1Z(this.gr, this.gn, this.go, this.gp, this.HCi25, this.DHnxq, this.Z4Pz7Z);
+                gs = new eVnf1Z(this.gr, this.gn, this.go, this.gp, this.HCi25, this.DHnxq, this.verifySystemUserUpdate);
                 RdqBsZ();
             }
         }

@@ -183,7 +183,7 @@ namespace ListUpdaterEngine
             gl = string.Empty;
             metadataFileStatus = string.Empty;
             DHnxq = "";
-            Z4Pz7Z = "";
+            verifySystemUserUpdate = "";
             gv = "";
             gw = "";
             gx = "";

@@ -331,7 +331,7 @@ namespace ListUpdaterEngine
                 }
                 fp = new eVnf1Z(
                     this.fq, this.fl,
-                     this.fm, this.fn, this.HCi25, DHnxq, Z4Pz7Z);
+                     this.fm, this.fn, this.HCi25, DHnxq, verifySystemUserUpdate);
                 // The flag is cleared after the processor exists and before items run.
                 // ProcessItems depends on that fresh state.
                 ResetProcessingFlag();
