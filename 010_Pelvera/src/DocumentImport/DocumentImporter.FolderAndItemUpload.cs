@@ -143,7 +143,7 @@ namespace DocumentImport {
             // The item must be built before the log fields are set, because fa takes its display
             // URL.
             folderItem = AppConfig.UserResolver.Ifpm9(targetFolderPath);
-            folderItem.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.EcG1CZ);
+            folderItem.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.TimeFormat);
             folderItem.UserIdQueryType = AppConfig2.DateFormats.NR9L9Z;
             ey = Resources.ResourceStrings.con();
             ez = Resources.ResourceStrings.coo();
@@ -606,7 +606,7 @@ namespace DocumentImport {
                                         }
                                     }
                                 }
-                                remoteFile.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.EcG1CZ);
+                                remoteFile.DateFormat = string.Concat(AppConfig2.DateFormats.dbh, Resources.ResourceStrings.Ө(), AppConfig2.DateFormats.TimeFormat);
                                 remoteFile.UserIdQuery = AppConfig2.DateFormats.NR9L9Z;
                                 fy = true;
                                 // ImportFile sets the per-file status itself. A log row is written
@@ -917,7 +917,7 @@ namespace DocumentImport {
             string errorText = string.Empty;
             try
             {
-                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.oPGmyZ, false);
+                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.CheckInComment, false);
                 // Tries the check-in with the flag set to true first. Any error other than a SOAP
                 // fault is retried once with the flag set to false.
                 document.CheckIn(comment, true);
@@ -933,7 +933,7 @@ namespace DocumentImport {
                 result = false;
                 try
                 {
-                    comment = ExpandPathTemplate(AppConfig2.CheckInSettings.oPGmyZ, false);
+                    comment = ExpandPathTemplate(AppConfig2.CheckInSettings.CheckInComment, false);
                     // The format call has no arguments, so braces in the expanded comment make it
                     // throw and this retry fail.
                     document.CheckIn(string.Format(comment, new object[0]), false);
@@ -964,7 +964,7 @@ namespace DocumentImport {
             string comment = string.Empty;
             try
             {
-                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.oPGmyZ, false);
+                comment = ExpandPathTemplate(AppConfig2.CheckInSettings.CheckInComment, false);
                 document.CheckInOverwrite(comment);
             }
             catch (global::System.Web.Services.Protocols.SoapException ex)

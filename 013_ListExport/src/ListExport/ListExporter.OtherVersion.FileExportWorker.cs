@@ -621,14 +621,14 @@ namespace ListExport
                             List<string> columnNames = new List<string>() { ExportStrings.м(), ExportStrings.н(), ExportStrings.о() };
 
                             // create an new metadata column for the 'source path'
-                            xe.ESVwgZ = xe.MetadataFileWriter.AddColumn(ExportStrings.м(), ExportStrings.п(), true);
+                            xe.SourcePathColumn = xe.MetadataFileWriter.AddColumn(ExportStrings.м(), ExportStrings.п(), true);
 
                             // check if the exporting actions has configured to download physical file
                             if (xe.ExportSettings.FileOptions.ExportPhysicalFile)
                             {
                                 // create a new metadata column for the 'target path'
                                 columnNames.Insert(1, ExportStrings.р());
-                                xe.KnaehZ = xe.MetadataFileWriter.AddColumn(ExportStrings.р(), ExportStrings.п(), true);
+                                xe.TargetPathColumn = xe.MetadataFileWriter.AddColumn(ExportStrings.р(), ExportStrings.п(), true);
                             }
 
                             // The header column order set here must match the order in which
@@ -657,8 +657,8 @@ namespace ListExport
                 {
                     // Values are written in header order: source, target, one empty value, created
                     // date, modified date. Then the row is committed.
-                    xe.MetadataFileWriter.SetValue(xe.ESVwgZ, sourcePath);
-                    xe.MetadataFileWriter.SetValue(xe.KnaehZ, targetPath);
+                    xe.MetadataFileWriter.SetValue(xe.SourcePathColumn, sourcePath);
+                    xe.MetadataFileWriter.SetValue(xe.TargetPathColumn, targetPath);
                     xe.MetadataFileWriter.__na6d1418037554e03621158fd(null, false);
                     xe.MetadataFileWriter.ButXn(createdDate, false);
                     xe.MetadataFileWriter.ButXn(modifiedDate, false);

@@ -815,7 +815,7 @@ namespace ListExport
             {
                 requestManager = new ExportRequests.RequestManager(qu,
                     rb(), qw, ExportSettings.SourceSite.Provider, OVau3Z);
-                requestManager.Hhb6wZ(ConnectionType.REMOTING);
+                requestManager.SetConnectionType(ConnectionType.REMOTING);
                 var mes = string.Empty;
                 searchClient = requestManager.__nf0aee4889e3db025d72c081c(siteUrl,
                     ref mes);
@@ -825,7 +825,7 @@ namespace ListExport
                 {
                     if (searchClient.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP_2007)
                     {
-                        clientContext = searchClient.IMiGnZ();
+                        clientContext = searchClient.GetSearchService();
                         if ((clientContext != null))
                         {
                             // A service reporting Query is switched to Keyword when the settings
@@ -840,7 +840,7 @@ namespace ListExport
                             {
                                 SearchType = SearchServiceType.Query;
                                 ruleItems = clientContext.__n7ed5691269936f9d224384a6();
-                                scopeItems = clientContext.Vfd1ZZ();
+                                scopeItems = clientContext.GetScopes();
                             }
                             else if (clientContext.__ne4e49f9f48beede450bd055a() == SearchServiceType.Search)
                             {
@@ -854,7 +854,7 @@ namespace ListExport
                                 try
                                 {
                                     ruleItems = clientContext.__n7ed5691269936f9d224384a6();
-                                    scopeItems = clientContext.Vfd1ZZ();
+                                    scopeItems = clientContext.GetScopes();
 
                                     Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.ach(), a.ExportStrings.ayb(), scopeItems.__nf39aa3e85a3b7f8f08a00fcd().ToString(), ruleItems.__nf39aa3e85a3b7f8f08a00fcd().ToString());
                                 }

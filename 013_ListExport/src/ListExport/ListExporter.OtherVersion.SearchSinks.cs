@@ -99,7 +99,7 @@ namespace ListExport
                 //--------------------------------------------------------------
                 // Extract data from each search result item...
                 //--------------------------------------------------------------
-                __nb4d7df16034c50d179745818.FIT6qZ searchResult = (__nb4d7df16034c50d179745818.FIT6qZ)srchResult;
+                __nb4d7df16034c50d179745818.SearchResultParameters searchResult = (__nb4d7df16034c50d179745818.SearchResultParameters)srchResult;
                 // Any exception while handling one result is logged and not rethrown, so a single
                 // bad item does not end collection of the rest.
                 try
@@ -109,8 +109,8 @@ namespace ListExport
                     // for the AutoQuery request type.
                     if (owner.IsBufferingEnabled)
                     {
-                        Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.acf(), a.ExportStrings.acg(), searchResult.BYp5WZ(), searchResult.__n96721c4975aac70a023ed9e8(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.evyBUZ().ToString());
-                        sink.DispatchSearchResult(searchResult.BYp5WZ(), searchResult.__n96721c4975aac70a023ed9e8(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.evyBUZ().ToString());
+                        Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.acf(), a.ExportStrings.acg(), searchResult.BYp5WZ(), searchResult.__n96721c4975aac70a023ed9e8(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.Modified().ToString());
+                        sink.DispatchSearchResult(searchResult.BYp5WZ(), searchResult.__n96721c4975aac70a023ed9e8(), searchResult.__nc946250ae964604b0d3a5acf().ToString(), searchResult.Modified().ToString());
                     }
                     else
                     {

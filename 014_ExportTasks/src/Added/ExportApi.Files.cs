@@ -101,7 +101,7 @@ namespace ExportApi
 
         public Task<IList<ExportAttachment>> __nfc0d25438ea2676ecba47270() => GetAttachmentsAsync();
 
-        public bool Y1Nn6Z() => Target.HasAttachments;
+        public bool HasAttachments() => Target.HasAttachments;
 
         public async Task<ItemDetails> nQbPw()
         {
@@ -322,7 +322,7 @@ namespace ExportApi
         public Task<TimeZoneInfo> b3xyB() => Task.FromResult<TimeZoneInfo>(null);
 
         /// <summary>The name of the web's time zone (its regional settings).</summary>
-        public async Task<string> nhBibZ()
+        public async Task<string> GetTimeZoneName()
         {
             System.Xml.XPath.XPathDocument document = await Web.Context.GetDocumentAsyncWithRetry(Web.ServerRelativeUrl.TrimEnd('/') + "/_api/web/RegionalSettings/TimeZone");
             return document?.CreateNavigator().SelectSingleNode("//d:Description", SPClaimsContext.DefaultNamespaces)?.Value ?? string.Empty;
@@ -337,7 +337,7 @@ namespace ExportApi
         public Task<bool> __n4fa81ef9ed39e17295426489() => Target.IsUnique;
 
         /// <summary>The item's sharing links (by kind), read through the client object model.</summary>
-        public Dictionary<string, string> Aqp8aZ() => Target.GetSharingLinks();
+        public Dictionary<string, string> GetSharingLinks() => Target.GetSharingLinks();
 
         /// <summary>The values of the given columns of the item.</summary>
         public async Task<Dictionary<ExportContext2, FieldCellValue>> __nb96cb649dcce06cb98d193f3(List<ExportContext2> columns)

@@ -183,7 +183,7 @@ namespace ExportTasks
 								// Fetched once and reused for every later version of the item.
 								if(siteProperties == null)
 								{
-									siteProperties = this.session.Aqp8aZ();
+									siteProperties = this.session.GetSharingLinks();
 								}
 
 								fields.Add(StringTable.ReadText353(), (this.siteProperties.ContainsKey(StringTable.DecodeAt20972Len12()) ? this.siteProperties[StringTable.DecodeAt20972Len12()] : ""));
@@ -538,7 +538,7 @@ namespace ExportTasks
 				// ignoring case. With no match the date is written unconverted.
 				if (timeZone == null)
 				{
-					string timeZoneName = await session.GetList().GetWeb().nhBibZ();
+					string timeZoneName = await session.GetList().GetWeb().GetTimeZoneName();
 					System.Collections.ObjectModel.ReadOnlyCollection<TimeZoneInfo> systemTimeZones = TimeZoneInfo.GetSystemTimeZones();
 					if (!string.IsNullOrWhiteSpace(timeZoneName))
 					{
@@ -630,14 +630,14 @@ namespace ExportTasks
 							{
 								// Both dates are normalized by the same converter before
 								// comparing, so only the part it keeps decides a match.
-								if (DateTime.Equals(Converters.__nac7c2d90d8c24fd08414354e.peVM4Z(fieldDate), Converters.__nac7c2d90d8c24fd08414354e.peVM4Z(recordDate)))
+								if (DateTime.Equals(Converters.__nac7c2d90d8c24fd08414354e.TruncateToSeconds(fieldDate), Converters.__nac7c2d90d8c24fd08414354e.TruncateToSeconds(recordDate)))
 								{
 									if (fieldVersion.Attributes[fieldAttribute] != null)
 									{
 										var timeZone = await session.GetList().GetWeb().b3xyB();
 
 										#region "-- Conversion FileModified Time To UTC Time --"
-										var timeZoneName = await session.GetList().GetWeb().nhBibZ();
+										var timeZoneName = await session.GetList().GetWeb().GetTimeZoneName();
 
 										record.FolderName = MetadataResolver.Create(fieldKey, fieldVersion.Attributes[fieldAttribute].Value, timeZoneId, timeZone,
 											timeZoneName, exporter.IdByTitle, exporter.ItemsById, exportTask.LogId).Resolve();
@@ -970,7 +970,7 @@ namespace ExportTasks
 
 				if (this.version.__nb51a80b70327edd44be69cbd() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
 				{
-					siteProperties = this.session.Aqp8aZ();
+					siteProperties = this.session.GetSharingLinks();
 					fields.Add(StringTable.ReadText353(), (this.siteProperties.ContainsKey(StringTable.DecodeAt20972Len12()) ? this.siteProperties[StringTable.DecodeAt20972Len12()] : ""));
 					fields.Add(StringTable.ReadText354(), (this.siteProperties.ContainsKey(StringTable.DecodeAt19894Len32()) ? this.siteProperties[StringTable.DecodeAt19894Len32()] : ""));
 					fields.Add(StringTable.ReadText355(), (this.siteProperties.ContainsKey(StringTable.DecodeAt18120Len32()) ? this.siteProperties[StringTable.DecodeAt18120Len32()] : ""));

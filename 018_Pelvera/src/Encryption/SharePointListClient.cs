@@ -74,7 +74,7 @@ namespace Encryption
 			webServiceURL = webServiceUrl;
 
 			ats = globalDetails;
-			exporterCredentials = globalDetails.eCA40Z();
+			exporterCredentials = globalDetails.GetCredentials();
 
 			isConnect = false;
 			successfulWebServiceCall = false;
@@ -112,7 +112,7 @@ namespace Encryption
 			webServiceURL = webServiceUrl;
 
 			ats = globalDetails;
-			exporterCredentials = globalDetails.eCA40Z();
+			exporterCredentials = globalDetails.GetCredentials();
 			atr = sharePointVersion;
 
 			isConnect = false;
@@ -588,7 +588,7 @@ namespace Encryption
 						{
 							fieldsList = new List<string>();
 
-							foreach (ColumnDefinition cd in viewDetail.P4eYRZ())
+							foreach (ColumnDefinition cd in viewDetail.GetViewFields())
 							{
 								fieldsList.Add(cd.GetInternalName());
 							}
@@ -673,7 +673,7 @@ namespace Encryption
 						{
 							fieldsList = new List<string>();
 
-							foreach (ColumnDefinition cd in viewDetail.P4eYRZ())
+							foreach (ColumnDefinition cd in viewDetail.GetViewFields())
 							{
 								fieldsList.Add(cd.GetInternalName());
 							}

@@ -183,7 +183,7 @@ namespace ListUpdaterEngine
             gl = string.Empty;
             metadataFileStatus = string.Empty;
             DHnxq = "";
-            Z4Pz7Z = "";
+            verifySystemUserUpdate = "";
             gv = "";
             gw = "";
             gx = "";
@@ -269,7 +269,7 @@ namespace ListUpdaterEngine
             return true;
         }
 
-        internal override bool FTcjlZ()
+        internal override bool BeginUpdateProcess()
         {
             // The mapping settings are rebuilt on every call, so any earlier mapping is replaced.
             hd = Pelvera.DocKIT.Controls.MappingSettings.__n7c6805c69d6f2747d1d935f8("");
@@ -337,7 +337,7 @@ namespace ListUpdaterEngine
             string parentListItemFolderPath = string.Empty;
             string message = string.Empty;
 
-            if (__n5c1e09783da1c7be7dfb7583() && FTcjlZ())
+            if (__n5c1e09783da1c7be7dfb7583() && BeginUpdateProcess())
             {
                 for (int rowIndex = 0; rowIndex < kf; rowIndex++)
                 {
@@ -510,10 +510,10 @@ namespace ListUpdaterEngine
                                         gz = ItemActionOptions.Delete;
                                         break;
                                     // When the configured action is not mapped, the action falls
-                                    // back to the base action type from VMq8UZ.
+                                    // back to the base action type from GetActionType.
                                     default:
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqw());
-                                        switch (gn.VMq8UZ())
+                                        switch (gn.GetActionType())
                                         {
                                             case BaseActionType.Update:
                                                 gz = ItemActionOptions.Update;
@@ -708,11 +708,11 @@ namespace ListUpdaterEngine
                                 }
                                 else
                                 {
-                                    // gv is cleared first so JUpVEZ can set it. If it stays empty,
+                                    // gv is cleared first so CheckMetadataRules can set it. If it stays empty,
                                     // PrepareCustomMetadataRuleTableStructure runs as the fallback.
                                     gv = "";
                                     mu(gr);
-                                    JUpVEZ();
+                                    CheckMetadataRules();
                                     if (string.IsNullOrEmpty(gv))
                                     {
                                         PrepareCustomMetadataRuleTableStructure();
@@ -941,8 +941,8 @@ namespace ListUpdaterEngine
                 }
             }
 
-            // gkzB2Z runs even when initialisation fails and no row is processed.
-            gkzB2Z();
+            // EndUpdateProcess runs even when initialisation fails and no row is processed.
+            EndUpdateProcess();
         }
 
         /// <summary>

@@ -19,7 +19,7 @@ namespace ListUpdaterEngine
         /// Runs every data row against the destination, one row at a time. Each row is read, its
         /// action and folder options are worked out, the site is reopened only when the row's path
         /// leaves the last site, and then the target object is processed. The loop runs only when
-        /// both checks in the opening condition pass. gkzB2Z is called once at the end, even when
+        /// both checks in the opening condition pass. EndUpdateProcess is called once at the end, even when
         /// no row ran.
         /// </summary>
         internal override void __nd4f19ef5d6c4534da34a22ef()
@@ -30,7 +30,7 @@ namespace ListUpdaterEngine
             String siteError = string.Empty;
             String errorMessage = string.Empty;
             
-            if ((  ((__n5c1e09783da1c7be7dfb7583())) && FTcjlZ()))
+            if ((  ((__n5c1e09783da1c7be7dfb7583())) && BeginUpdateProcess()))
             {
                 for (int  rowIndex = 0 ; rowIndex < fz ; rowIndex ++ )
                 {
@@ -256,7 +256,7 @@ namespace ListUpdaterEngine
                                                 // ones, the common Action property decides instead.
                                                 // Continue becomes Update and Delete becomes Delete.
                                                 // Anything else gives None.
-                                                switch (gl.VMq8UZ())
+                                                switch (gl.GetActionType())
                                                 {
                                                     case BaseActionType.Continue :
                                                         gx = ItemActionOptions.Update;
@@ -473,7 +473,7 @@ namespace ListUpdaterEngine
                                     if ((gp != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
-                                        // modes run JUpVEZ first and call PrepareCustomMetadataRuleTableStructure only when gt is
+                                        // modes run CheckMetadataRules first and call PrepareCustomMetadataRuleTableStructure only when gt is
                                         // still empty after it.
                                         if (ZLQ3L == a.y.ώ())
                                         {
@@ -485,7 +485,7 @@ namespace ListUpdaterEngine
                                         {
                                             gt = "";
                                             ir(gp);
-                                            JUpVEZ();
+                                            CheckMetadataRules();
                                             if (string.IsNullOrEmpty(gt) )
                                             {
                                                 PrepareCustomMetadataRuleTableStructure();
@@ -724,7 +724,7 @@ namespace ListUpdaterEngine
                      }   
                 }
             }
-            gkzB2Z();
+            EndUpdateProcess();
         }
         
         #region  Utility  Methods

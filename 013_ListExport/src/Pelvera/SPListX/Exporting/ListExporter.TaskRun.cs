@@ -684,7 +684,7 @@ namespace Pelvera.SPListX.Exporting
                     viewScope.Bmtde = eView.BYp5WZ();
                     List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> viewFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in eView.P4eYRZ())
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in eView.GetViewFields())
                     {
                         viewFields.Add(field);
                         // A field key that appears more than once keeps its first entry in gb.
@@ -760,7 +760,7 @@ namespace Pelvera.SPListX.Exporting
                             switch (fz.Metadata.MetadataFileFormat)
                             {
                                 case MetadataOptions.MetadataFileType.CSV: MetadataFileWriter = new ab((IMetadataTracker)this); break;
-                                case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new iks19Z((IMetadataTracker)this); break;
+                                case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new AccessExporter((IMetadataTracker)this); break;
                                 // The XLSX writer XlsxMetadataWriter is used only in the bam mode with search
                                 // buffering off. Every other XLSX case uses Mou8UZ.
                                 case MetadataOptions.MetadataFileType.XLSX: if (ZLQ3L == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
