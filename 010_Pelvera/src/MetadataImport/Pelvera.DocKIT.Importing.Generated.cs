@@ -226,7 +226,7 @@ namespace MetadataImport
 			m_objOutputWriter	= null;
 			m_objArchive = null;
 
-			bZ0Yj(p_fileName);
+			SetCustomFilePath(p_fileName);
 
 			if(PF7lmZ() != "")
 			{

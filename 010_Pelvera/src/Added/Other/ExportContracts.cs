@@ -52,7 +52,7 @@ namespace ExportContracts
         }
 
         /// <summary>Reads and saves the settings in the given folder instead of the tasks folder.</summary>
-        protected void bZ0Yj(string settingsPath)
+        protected void SetCustomFilePath(string settingsPath)
         {
             TaskSettingsPath = settingsPath;
         }

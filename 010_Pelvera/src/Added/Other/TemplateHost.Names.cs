@@ -17,7 +17,7 @@ namespace MetadataImport
             return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";
         }
 
-        /// <summary>Reads and saves the settings in the given folder instead of the tasks folder (bZ0Yj).</summary>
+        /// <summary>Reads and saves the settings in the given folder instead of the tasks folder (SetCustomFilePath).</summary>
         protected void SetCustomFilePath(string settingsPath)
         {
             TaskSettingsPath = settingsPath;

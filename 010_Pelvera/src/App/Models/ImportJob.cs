@@ -403,9 +403,9 @@ namespace App.Models
             batchTable = new DataTable();
             metadataTable = new DataTable();
             InitializeSeparators();
-            // This is the only difference from the other constructor. argument goes to bZ0Yj
+            // This is the only difference from the other constructor. argument goes to SetCustomFilePath
             // before the Read step.
-            base.bZ0Yj(argument);
+            base.SetCustomFilePath(argument);
             if (base.PF7lmZ() != "")
             {
                 Read();

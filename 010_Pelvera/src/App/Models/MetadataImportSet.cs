@@ -189,7 +189,7 @@ namespace App.Models
 			this.Storage.Value = this.ConnectionTable.MetadataXmlRoot;
 		}
 		/// <summary>
-		/// Same as the two-argument constructor, except that m goes to base.bZ0Yj before PF7lmZ is
+		/// Same as the two-argument constructor, except that m goes to base.SetCustomFilePath before PF7lmZ is
 		/// checked and the settings are read.
 		/// </summary>
 		public MetadataImportSet(string e, string h, string m) : base(e, h)
@@ -197,7 +197,7 @@ namespace App.Models
 			this.job = null;
 			this.report = null;
 			this.history = null;
-			base.bZ0Yj(m);
+			base.SetCustomFilePath(m);
 			if (base.PF7lmZ() != "")
 			{
 				this.Read();
