@@ -24,11 +24,11 @@ namespace DocumentImport
             item = null;
             // Items are matched on an exact, case-sensitive docUrl. Count() and First() each run
             // the query over ImportRows2 again.
-            matchingItems = from ListInfo info in ImportRows2 where info.YL42p == docUrl select info;
+            matchingItems = from ListInfo info in ImportRows2 where info.Url == docUrl select info;
             if (matchingItems.Count() == 0)
             {
                 item = new ListInfo();
-                item.YL42p = docUrl;
+                item.Url = docUrl;
                 item.bKItVZ = totalDocumentFilesTobeUploaded;
                 item.doc = totaldLookupFilesTobeUploaded;
                 item.dod = totalFilesTobeUploaded;

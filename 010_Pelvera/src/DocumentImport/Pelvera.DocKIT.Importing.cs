@@ -686,7 +686,7 @@ namespace DocumentImport
 			
 			public bool MatchesSource(ListInfo listInfo)
 			{
-				return string.Equals(listInfo.YL42p, sourceName, StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(listInfo.Url, sourceName, StringComparison.InvariantCultureIgnoreCase);
 			}
 		}
 		
@@ -736,7 +736,7 @@ namespace DocumentImport
 			
 			public bool MatchesName(ListInfo listInfo)
 			{
-				return string.Equals(listInfo.YL42p, name, StringComparison.InvariantCultureIgnoreCase);
+				return string.Equals(listInfo.Url, name, StringComparison.InvariantCultureIgnoreCase);
 			}
 		}
 		#endregion

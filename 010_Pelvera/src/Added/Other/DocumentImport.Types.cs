@@ -36,10 +36,10 @@ namespace DocumentImport
         public string dof;
     }
 
-    /// <summary>An imported item's row by its url (YL42p).</summary>
+    /// <summary>An imported item's row by its url (Url).</summary>
     public class ListInfo
     {
-        public string YL42p;
+        public string Url;
     }
 }
 

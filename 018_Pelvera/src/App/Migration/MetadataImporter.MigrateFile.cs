@@ -656,7 +656,7 @@ namespace App.Migration
 
                         foreach (PendingOperation operation in Kw9uNZ)
                         {
-                            ea = operation.YL42p;
+                            ea = operation.Url;
                             objectName = operation.dym;
                             targetName = operation.FIvFQ;
                             eh = operation.dyn;
