@@ -175,7 +175,7 @@ namespace DocumentImport
 				// to 0 at the start of a block.
 				this.blockStartIndex = this.task.CompletedSize;
 				
-				this.WpXGV = this.task.ResultStream.GetWeb();
+				this.web = this.task.ResultStream.GetWeb();
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
@@ -183,7 +183,7 @@ namespace DocumentImport
 				// The query text depends on the server's version family. SPVO365 servers get the
 				// same query here and in FolderDownloadRequest; other servers get a different
 				// query for each request type.
-				if (this.WpXGV.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
+				if (this.web.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
 				{
 					this.viewQuery.iNo03Z(Messages.ber());
 				}
@@ -198,7 +198,7 @@ namespace DocumentImport
 			/// </summary>
 			~FolderUploadRequest()
 			{
-				this.WpXGV = null;
+				this.web = null;
 				this.resultStream = null;
 				this.viewQuery = null;
 			}
@@ -353,12 +353,12 @@ namespace DocumentImport
 				this.subItemIndex = index;
 				this.blockStartIndex = this.task.CompletedSize;
 				
-				this.WpXGV = this.task.ResultStream.GetWeb();
+				this.web = this.task.ResultStream.GetWeb();
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
 				this.viewQuery = new __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950();
-				if (this.WpXGV.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
+				if (this.web.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
 				{
 					this.viewQuery.iNo03Z(Messages.ber());
 				}
@@ -371,7 +371,7 @@ namespace DocumentImport
 			~FolderDownloadRequest()
 			{
 				this.info = null;
-				this.WpXGV = null;
+				this.web = null;
 				this.resultStream = null;
 				this.viewQuery = null;
 				this.task = null;
@@ -442,7 +442,7 @@ namespace DocumentImport
 						{
 							// Cancels the remaining requests on the manager instead of just
 							// skipping this item.
-							WpXGV.RequestManager.ZYKeJ(RequestType.Cancel);
+							web.RequestManager.ZYKeJ(RequestType.Cancel);
 							return;
 						}
 						
