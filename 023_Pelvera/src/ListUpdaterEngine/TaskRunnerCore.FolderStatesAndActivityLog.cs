@@ -430,11 +430,11 @@ namespace ListUpdaterEngine
                         // user.
                         folderClientContext.ExecuteQuery();
 
-                        // The library settings and the live list settings are captured as JN2Mh
+                        // The library settings and the live list settings are captured as SPListSettings
                         // snapshots before any change; updates go ahead only when ol reports they
                         // match.
-                        JN2Mh fLibrarySettings = new JN2Mh(gr);
-                        JN2Mh fListSeettings = new JN2Mh(folderList);
+                        SPListSettings fLibrarySettings = new SPListSettings(gr);
+                        SPListSettings fListSeettings = new SPListSettings(folderList);
                         if (fLibrarySettings.ol(fListSeettings))
                         {
                             // Records whether the approval status was already written during the
@@ -597,7 +597,7 @@ namespace ListUpdaterEngine
 
                             // A new snapshot is compared with the library settings; a mismatch
                             // means the restore did not take effect and is only logged.
-                            JN2Mh fListSettingsRvtr = new JN2Mh(folderList);
+                            SPListSettings fListSettingsRvtr = new SPListSettings(folderList);
                             if (fLibrarySettings.ol(fListSettingsRvtr) == false)
                             {
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateFileMetadata", "6621", "EntityRestore", "DEBUG : Entity Restore failed due to Metadata update.");
