@@ -191,7 +191,7 @@ namespace ListUpdaterEngine
             actionColumnName = "";
             rowAction = "";
             attachmentColumn = "";
-            G9UG9 = "";
+            rowAttachment = "";
             gz = ItemActionOptions.UpdateOrCreate;
             ha = FolderDeleteOption.None;
             yHLRAZ = true;
@@ -427,7 +427,7 @@ namespace ListUpdaterEngine
                                 jp = "";
                             }
 
-                            // rowAction and G9UG9 are not reset for each row. When the column is
+                            // rowAction and rowAttachment are not reset for each row. When the column is
                             // missing or the option is off, the value from the previous row
                             // carries over.
                             if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(actionColumnName) != -1)
@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
                             }
                             if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(attachmentColumn) != -1)
                             {
-                                G9UG9 = (DBNull.Value.Equals(dr[attachmentColumn]) ? "" : dr[attachmentColumn].ToString());
+                                rowAttachment = (DBNull.Value.Equals(dr[attachmentColumn]) ? "" : dr[attachmentColumn].ToString());
                             }
                         }
                         catch (Exception error)

@@ -143,7 +143,7 @@ namespace ListUpdaterEngine
                                     }
 
                                     // When the action or attachment column is absent, rowAction or
-                                    // G9UG9 keeps whatever the previous row set, because neither
+                                    // rowAttachment keeps whatever the previous row set, because neither
                                     // is reset for each row here.
                                     if (gl.Metadata.MixedActionOption)
                                     {
@@ -157,7 +157,7 @@ namespace ListUpdaterEngine
                                     {
                                         if (row.Table.Columns.IndexOf(attachmentColumn) != -1)
                                         {
-                                            G9UG9 = (DBNull.Value.Equals(row[attachmentColumn])) ? "" : row[attachmentColumn].ToString();                                        
+                                            rowAttachment = (DBNull.Value.Equals(row[attachmentColumn])) ? "" : row[attachmentColumn].ToString();                                        
                                         }
                                     }
                                 }

@@ -296,7 +296,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private void jr(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, string key)
         {
             System.Data.DataRow[] rows = null;
-            G9UG9 = "";
+            rowAttachment = "";
             rows = jq(key);
             // An existing entry is handled with __nbcc0a91c7bd58cc4d081c7cc only when either
             // overwrite option is chosen, and never when fc is set.
@@ -341,7 +341,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             if (rows != null && rows.Length != 0 && !string.IsNullOrEmpty(attachmentColumn))
             {
                 // A DBNull cell becomes an empty string, which avoids a literal "null" text.
-                G9UG9 = System.DBNull.Value.Equals(gi[attachmentColumn]) ? "" : gi[attachmentColumn].ToString();
+                rowAttachment = System.DBNull.Value.Equals(gi[attachmentColumn]) ? "" : gi[attachmentColumn].ToString();
             }
 
             ld(listItem);
