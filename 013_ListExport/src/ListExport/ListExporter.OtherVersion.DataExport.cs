@@ -265,9 +265,9 @@ namespace ListExport
                 // A placeholder type is replaced by the field's own type, so the branches below
                 // see the real type. The change is made on a copy and does not persist to
                 // settingsTable.
-                if (string.Equals(fieldSetting.fPbqP, ExportStrings.NestsProvision) && !string.IsNullOrEmpty(field.EI1Cm()))
+                if (string.Equals(fieldSetting.fPbqP, ExportStrings.NestsProvision) && !string.IsNullOrEmpty(field.GetTypeAsString()))
                 {
-                    fieldSetting.fPbqP = field.EI1Cm();
+                    fieldSetting.fPbqP = field.GetTypeAsString();
                 }
 
                 MetadataFormats matchingFormat = null;

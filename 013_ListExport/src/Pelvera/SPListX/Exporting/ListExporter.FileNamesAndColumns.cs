@@ -1050,9 +1050,9 @@ namespace Pelvera.SPListX.Exporting
 			{
 				#region Check and customize the lookup values
 				if (string.Equals(columnData.fPbqP, be.З()) && !string.IsNullOrEmpty(
-					columnScope.yo.EI1Cm()))
+					columnScope.yo.GetTypeAsString()))
 				{
-					columnData.fPbqP = columnScope.yo.EI1Cm();
+					columnData.fPbqP = columnScope.yo.GetTypeAsString();
 				}
 				#endregion Check and customize the lookup values
 

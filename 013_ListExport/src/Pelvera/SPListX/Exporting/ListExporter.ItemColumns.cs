@@ -458,11 +458,11 @@ namespace Pelvera.SPListX.Exporting
 		{
 			try
 			{
-				// A column whose type is bg.е() takes the field's own type from EI1Cm(), so the
+				// A column whose type is bg.е() takes the field's own type from GetTypeAsString(), so the
 				// formatting below dispatches on the actual type.
-				if (string.Equals(column.fPbqP, bg.е()) && !string.IsNullOrEmpty(field.EI1Cm()))
+				if (string.Equals(column.fPbqP, bg.е()) && !string.IsNullOrEmpty(field.GetTypeAsString()))
 				{
-					column.fPbqP = field.EI1Cm();
+					column.fPbqP = field.GetTypeAsString();
 				}
 				MetadataFormats metadataFormats = null;
 				List<MetadataFormats> metadataCustomFormats = hw.Metadata.MetadataCustomFormats;
