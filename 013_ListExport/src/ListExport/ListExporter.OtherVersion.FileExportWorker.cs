@@ -634,7 +634,7 @@ namespace ListExport
                             // The header column order set here must match the order in which
                             // WriteMetadataEntry writes its values.
                             xe.MetadataFileWriter.FBTW2Z = columnNames;
-                            xe.MetadataFileWriter.B9bLt(null);
+                            xe.MetadataFileWriter.AddColumnHeaders(null);
                         }
                     }
                     catch (Exception ex)

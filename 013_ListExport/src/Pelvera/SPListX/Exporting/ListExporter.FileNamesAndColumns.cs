@@ -759,7 +759,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// Create the metadata columns.
-					MetadataFileWriter.B9bLt(ColumnSet.bns.GetEnumerator());
+					MetadataFileWriter.AddColumnHeaders(ColumnSet.bns.GetEnumerator());
 				}
 				catch (ApplicationException appEx)
 				{

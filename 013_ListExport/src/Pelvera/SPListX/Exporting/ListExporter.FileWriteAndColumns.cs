@@ -455,7 +455,7 @@ namespace Pelvera.SPListX.Exporting
 
                     // Field columns are added in the order of ColumnSet.azk. WriteMetadataRow writes
                     // cell values in that same order, so both must walk the same collection.
-                    MetadataFileWriter.B9bLt(ColumnSet.azk.GetEnumerator());
+                    MetadataFileWriter.AddColumnHeaders(ColumnSet.azk.GetEnumerator());
                 }
                 catch (System.ApplicationException ex)
                 {

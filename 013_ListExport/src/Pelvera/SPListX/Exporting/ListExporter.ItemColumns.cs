@@ -27,7 +27,7 @@ namespace Pelvera.SPListX.Exporting
 				try
 				{
 					MetadataFileWriter.AlternateHeaders = hw.AlternateHeaders;
-					// Column handles must be created before B9bLt registers the field columns, so
+					// Column handles must be created before AddColumnHeaders registers the field columns, so
 					// they come first in the output. The third argument differs per column and is
 					// left as each call passes it.
 					ic = MetadataFileWriter.AddColumn(bg.afa(), bg.з(), true);
@@ -67,7 +67,7 @@ namespace Pelvera.SPListX.Exporting
 							E9JvAZ = MetadataFileWriter.AddColumn(bg.auw(), bg.з(), false);
 						}
 					}
-					MetadataFileWriter.B9bLt(ColumnSet.bqy.GetEnumerator());
+					MetadataFileWriter.AddColumnHeaders(ColumnSet.bqy.GetEnumerator());
 				}
 				catch (ApplicationException e)
 				{

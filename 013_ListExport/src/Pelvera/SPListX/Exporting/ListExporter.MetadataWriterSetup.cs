@@ -74,7 +74,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 
 						// The two header columns from afa and, when physical files are exported,
-						// afe must be registered before B9bLt runs; afe is inserted at index 1 so
+						// afe must be registered before AddColumnHeaders runs; afe is inserted at index 1 so
 						// it sits second in the header list.
 						if (st.MetadataFileWriter != null)
 						{
@@ -86,7 +86,7 @@ namespace Pelvera.SPListX.Exporting
 								st.KnaehZ = st.MetadataFileWriter.AddColumn(bg.afe(), bg.afd(), true);
 							}
 							st.MetadataFileWriter.FBTW2Z = lstMetadataHeaders;
-							st.MetadataFileWriter.B9bLt(null);
+							st.MetadataFileWriter.AddColumnHeaders(null);
 						}
 					}
 					catch (Exception caught)
