@@ -873,7 +873,7 @@ namespace ListUpdaterEngine
                                 // The new folder becomes the target of this row and is also kept
                                 // in ge.
                                 ge = newList;
-                                x1MoG = RemoteObjectType.List;
+                                cachedTargetObjectType = RemoteObjectType.List;
                                 jr = newList;
                                 js = RemoteObjectType.List;
                             }

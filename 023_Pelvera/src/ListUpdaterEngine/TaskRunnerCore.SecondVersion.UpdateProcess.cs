@@ -651,7 +651,7 @@ namespace ListUpdaterEngine
                                         // in the same fields GetTargetObject reads. A following
                                         // row with the same path then reuses it.
                                         gc = folder;
-                                        x1MoG = RemoteObjectType.SourceFolder;        
+                                        cachedTargetObjectType = RemoteObjectType.SourceFolder;        
                                         fl = folder;
                                         fm = RemoteObjectType.SourceFolder;
                                     }
@@ -763,7 +763,7 @@ namespace ListUpdaterEngine
         
         /// <summary>
         /// Resolves a row path to a list, folder or item on the open site. The last path and its
-        /// result are cached in gb, gc and x1MoG, so repeated rows do not query again. A path equal
+        /// result are cached in gb, gc and cachedTargetObjectType, so repeated rows do not query again. A path equal
         /// to the site URL, ignoring case and trailing slashes, resolves to the list itself.
         /// </summary>
         private object GetTargetObject(String path, DataRow row,ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType)
@@ -785,21 +785,21 @@ namespace ListUpdaterEngine
                         remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList;
                         gb = targetPath;
                         result = gp;
-                        x1MoG = remoteObjectType;
+                        cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }
                     else
                     {
                         gb = targetPath;
                         result = gp.__n86160922911807d518cf89cb(targetPath,ref remoteObjectType);  
-                        x1MoG = remoteObjectType;
+                        cachedTargetObjectType = remoteObjectType;
                         gc = result;
                     }
                 }
                 else
                 {
                     result = gc;
-                    remoteObjectType = x1MoG;
+                    remoteObjectType = cachedTargetObjectType;
                 }
 
                 // In mode um a list or folder target can widen the action. "Delete Folder Items
