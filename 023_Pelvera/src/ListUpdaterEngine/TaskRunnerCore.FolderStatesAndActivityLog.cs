@@ -770,7 +770,7 @@ namespace ListUpdaterEngine
 		/// <summary>
         /// Method used to check ErrorNumber parameter and increment the error count
         /// </summary>
-        public void sLX8l()
+        public void IncrementErrorCount()
         {
             try
             {
@@ -852,7 +852,7 @@ namespace ListUpdaterEngine
                         // Persist error log when it have error messages
                         this.WriteError();
                         // increment error counter for resumption control
-                        this.sLX8l();
+                        this.IncrementErrorCount();
                     }
                     // Status "1300" is reported through nk, then the error columns are cleared so
                     // the next record does not carry this row's errors.

@@ -485,7 +485,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Counts how often the same error has occurred in a row.
         /// </summary>
-        public void sLX8l()
+        public void IncrementErrorCount()
         {
             try
             {
@@ -605,7 +605,7 @@ namespace ListUpdaterEngine
 
                         lw();
 
-                        sLX8l();
+                        IncrementErrorCount();
                     }
 
                     // The state is reset so that the next item starts as Incomplete.

@@ -57,14 +57,14 @@ namespace Pelvera.SPListX.Exporting
                     jy.Flush();
                     // A negative ResultNumber or a non-empty ResultRemarks marks the list as failed. That bumps
                     // both counters, records the web request, refreshes the options row and calls
-                    // sLX8l before the track row is saved.
+                    // IncrementErrorCount before the track row is saved.
                     if (ResultNumber < 0 || ResultRemarks != string.Empty)
                     {
                         failedCount++;
                         taskErrorCount++;
                         LogWebRequest();
                         TrackExportOptions();
-                        sLX8l();
+                        IncrementErrorCount();
                     }
                     // The track row is saved with an Incomplete result and a temporary ResultRemarks
                     // value. ResultRemarks is then cleared and errorNotes replaced, so the next list starts
