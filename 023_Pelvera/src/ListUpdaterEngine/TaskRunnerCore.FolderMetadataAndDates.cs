@@ -432,7 +432,7 @@ namespace ListUpdaterEngine
 			SetErrorOrWarningMessage(approvalStatusError, qsvqbZ);
 			SetErrorOrWarningMessage(RHTEP, hk);
 			SetErrorOrWarningMessage(ir, hl);
-			SetErrorOrWarningMessage(_createdByErrorDescription, rEG4R);
+			SetErrorOrWarningMessage(_createdByErrorDescription, _isCreatedByError);
 			SetErrorOrWarningMessage(_modifiedByErrorDescription, hm);
 			// With no matching row, the prefix chosen depends on whether the item is also being
 			// rejected.

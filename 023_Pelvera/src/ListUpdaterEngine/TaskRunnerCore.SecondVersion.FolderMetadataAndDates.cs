@@ -497,7 +497,7 @@ namespace ListUpdaterEngine
             SetErrorOrWarningMessage(approvalStatusError, qsvqbZ);
             SetErrorOrWarningMessage(RHTEP, dg);
             SetErrorOrWarningMessage(em, dh);
-            SetErrorOrWarningMessage(_createdByErrorDescription, rEG4R);
+            SetErrorOrWarningMessage(_createdByErrorDescription, _isCreatedByError);
             SetErrorOrWarningMessage(_modifiedByErrorDescription, di);
             // When the source table exists but this item had no row, the message gets a prefix.
             // Which prefix is used depends on whether the item is still imported.

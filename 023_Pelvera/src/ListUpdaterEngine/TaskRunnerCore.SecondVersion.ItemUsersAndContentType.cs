@@ -23,7 +23,7 @@ namespace ListUpdaterEngine
                 // because the modifier block reuses it later.
                 this.dj = false;
                 string createdBy = "";
-                this.rEG4R = false;
+                this._isCreatedByError = false;
                 this._createdByErrorDescription = "";
                 // ix is called with a second argument of true here and false in the modifier
                 // block. A non-empty result skips the whole lookup and goes straight to the
@@ -190,7 +190,7 @@ namespace ListUpdaterEngine
                         }
                     }
                     // A non-empty message becomes either a plain note, when a fallback was used,
-                    // or a labelled failure that also sets rEG4R.
+                    // or a labelled failure that also sets _isCreatedByError.
                     if (!string.IsNullOrEmpty(createdByError))
                     {
                         if (this.dj)
@@ -200,7 +200,7 @@ namespace ListUpdaterEngine
                         else
                         {
                             this._createdByErrorDescription = this.jv(a.y.akb(), createdByError);
-                            this.rEG4R = true;
+                            this._isCreatedByError = true;
                         }
                     }
                     // The field is written only when the item reports the check from GetWeb as
@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    this.rEG4R = true;
+                    this._isCreatedByError = true;
                     this._createdByErrorDescription = this.jv(a.y.akb(), createdByError);
                 }
             }
