@@ -108,7 +108,7 @@ Public Class SiteExplorerControl
         sptRoot.IconIndex = tNode.IconIndex
         sptRoot.jts = tNode.jts
         sptRoot.jtt = tNode.jtt
-        sptRoot.qjACj = tNode.qjACj
+        sptRoot.ListCount = tNode.ListCount
         sptRoot.jtu = tNode.jtu
         ExplorerTreeView.Nodes.Add(sptRoot)
 
@@ -118,7 +118,7 @@ Public Class SiteExplorerControl
             newNode.IconIndex = node.IconIndex
             newNode.jts = node.jts
             newNode.jtt = node.jtt
-            newNode.qjACj = node.qjACj
+            newNode.ListCount = node.ListCount
             newNode.jtu = node.jtu
             sptRoot.Nodes.Add(newNode)
         Next
@@ -809,7 +809,7 @@ Public Class SiteExplorerControl
         Public Sub OnPrepareCollect(total As Integer) Implements ICollectProgress.OnPrepareCollect
             _total = total
             ' The announced total is stored on the parent node in jtu. ListCollectCallback uses
-            ' qjACj for the same purpose.
+            ' ListCount for the same purpose.
             _parentNode.jtu = total
         End Sub
 
@@ -962,7 +962,7 @@ Public Class SiteExplorerControl
 
         Public Sub OnPrepareCollect(total As Integer) Implements ICollectProgress.OnPrepareCollect
             _total = total
-            _parentNode.qjACj = total
+            _parentNode.ListCount = total
         End Sub
 
         Public Sub OnEndCollect() Implements ICollectProgress.OnEndCollect
