@@ -60,7 +60,7 @@ namespace DocumentImport
                 context.dne = itemId;
                 context.SPBD7 = targetSource;
                 context.mmwsJZ = parentSource;
-                context.dnf = mqB4C;
+                context.dnf = isAsync;
                 context.dnh = isTopLevel;
                 // Everything below depends on this check-in outcome; when LV1Y6 is false nothing
                 // is written and success stays false.
@@ -708,7 +708,7 @@ namespace DocumentImport
                     context.dne = itemId;
                     context.SPBD7 = session;
                     context.Vw6CRZ = properties;
-                    context.dnf = mqB4C;
+                    context.dnf = isAsync;
                     ImportOutcome outcome = ProcessCheckIn(context);
                     // An exact type match is used, so subclasses of FileItem or DocumentSource
                     // fall through and are not processed.

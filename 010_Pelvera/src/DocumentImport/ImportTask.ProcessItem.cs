@@ -276,7 +276,7 @@ namespace DocumentImport
                         context.dng = record;
                         context.dOwsGZ = fileSizeKb;
                         context.Vw6CRZ = fields;
-                        context.dnf = mqB4C;
+                        context.dnf = isAsync;
                         context.mmwsJZ = parentSource;
                         context.dnh = isRootItem;
                         context.bLn39 = itemTag;

@@ -461,7 +461,7 @@ namespace App.Importing
                       context.Response = entry;
                       context.Weight = fileRecordSize;
                       context.Parameters = migrationProperties;
-                      context.IsAsync = this.mqB4C;
+                      context.IsAsync = this.isAsync;
                       context.Options = e;
                       context.IsEncrypted = isSecurityChanged;
                       context.Summary = property;

@@ -63,7 +63,7 @@ namespace App.Importing
 				sPCtxObject.Count = folderLibIDAsFlId;
 				sPCtxObject.Request = spTargetItem;
 				sPCtxObject.Options = spOptionsItem;
-				sPCtxObject.IsAsync = mqB4C;
+				sPCtxObject.IsAsync = isAsync;
 				retCtxObject = SaveFile(sPCtxObject);
 				logInfo = retCtxObject.Result;
 				if (retCtxObject.ShowProgress)
@@ -615,7 +615,7 @@ namespace App.Importing
 					vlLstCtxObj.Count = itemId;
 					vlLstCtxObj.Request = entry;
 					vlLstCtxObj.Parameters = impLstProps;
-					vlLstCtxObj.IsAsync = mqB4C;
+					vlLstCtxObj.IsAsync = isAsync;
 					SyncRequest retObj = SaveFile(vlLstCtxObj);
 					// The exact runtime type is compared, so subclasses of either type match
 					// neither branch.
