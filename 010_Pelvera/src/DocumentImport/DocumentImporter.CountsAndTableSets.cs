@@ -137,7 +137,7 @@ namespace DocumentImport
 		{
 			totalSize = 0.0;
 			fh = 0.0;
-			fL1G9 = 0.0;
+			lastLoggedSize = 0.0;
 			handledItemCount = 0;
 			fi = 0;
 			fj = 0;

@@ -1040,12 +1040,12 @@ namespace DocumentImport
                     {
                         // Logs the cumulative uploaded size only when it has grown by at least
                         // 51200 since the last log. cz comes from ToKilobytes, so in kilobytes
-                        // that is every 50 MB. For example, with fL1G9 at 0, a total of 51199 logs
+                        // that is every 50 MB. For example, with lastLoggedSize at 0, a total of 51199 logs
                         // nothing and the next file that pushes fh to 51300 logs and moves the
                         // mark to 51300.
-                        if (this.fh >= this.fL1G9 + 51200d)
+                        if (this.fh >= this.lastLoggedSize + 51200d)
                         {
-                            this.fL1G9 = this.fh;
+                            this.lastLoggedSize = this.fh;
                             Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.blr(), ResourceStrings.cpz(), ResourceStrings.btd() + this.fh.ToString());
                         }
                         this.SaveRecord(SourceFileData.FullUrl, DestinationFolder, this.fc, this.ei);

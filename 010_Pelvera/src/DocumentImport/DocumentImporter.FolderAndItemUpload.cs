@@ -642,9 +642,9 @@ namespace DocumentImport {
                             }
                             // Writes a size line each time fh has grown by 51200 since the last
                             // line.
-                            if (fh >= fL1G9 + 51200.0)
+                            if (fh >= lastLoggedSize + 51200.0)
                             {
-                                fL1G9 = fh;
+                                lastLoggedSize = fh;
                                 Logging.LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.btc(), string.Concat(Resources.ResourceStrings.btd(), fh.ToString()));
                             }
                         }
