@@ -443,7 +443,7 @@ namespace BdcFields
 
         /// <summary>
         /// Returns null when nothing matches, when Lists came back empty, or when url is null.
-        /// Libraries whose Ms1sD is null are logged and skipped. Reading Lists fetches them on
+        /// Libraries whose RootFolder is null are logged and skipped. Reading Lists fetches them on
         /// first use.
         /// </summary>
         public LibraryInfo FindList(string url)
@@ -457,12 +457,12 @@ namespace BdcFields
                     try
                     {
                         // Compare the provided url with the actual list url
-                        if (library.Ms1sD != null)
+                        if (library.RootFolder != null)
                         {
                             // Matches when url equals the display url ignoring case, or starts
                             // with the display url followed by Ρ(). The first match in Lists order
                             // is returned.
-                            if ((string.Compare(url, library.Ms1sD.DisplayUrl, true) == 0) || (url.StartsWith(string.Concat(library.Ms1sD.DisplayUrl, ResourceStrings.Ρ()), true, null)))
+                            if ((string.Compare(url, library.RootFolder.DisplayUrl, true) == 0) || (url.StartsWith(string.Concat(library.RootFolder.DisplayUrl, ResourceStrings.Ρ()), true, null)))
                             {
                                 return library;
                             }

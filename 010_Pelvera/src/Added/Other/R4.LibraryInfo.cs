@@ -49,7 +49,7 @@ namespace BdcFields
         }
 
         /// <summary>The library's root folder; null when the library can't be read.</summary>
-        internal SharePointItem Ms1sD
+        internal SharePointItem RootFolder
         {
             get
             {

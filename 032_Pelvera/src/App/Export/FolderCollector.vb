@@ -72,7 +72,7 @@ Namespace App.Export
                 Select Case objectType
                     Case RemoteObjectType.List
                         Me.currentList = CType(remoteItem, f.ListInfo)
-                        Me.currentFolder = currentList.Ms1sD
+                        Me.currentFolder = currentList.RootFolder
                     Case RemoteObjectType.Folder
                         currentFolder = CType(remoteItem, f.FolderInfo)
                         Me.currentList = currentFolder.EHXAcZ
