@@ -220,7 +220,7 @@ Partial Public Class ImportResultsForm
     End Function
 
     ''' <summary>
-    ''' s comes from FileUtilities.M8HqY, total from DirectoryCounter.IL1sN, and dcfileCount holds
+    ''' s comes from FileUtilities.EnumerateFiles, total from DirectoryCounter.IL1sN, and dcfileCount holds
     ''' the byte count. Which of them are filled depends on the key from Getquery. All three are
     ''' reset to 0 first and again on any exception, so an unreadable path shows zeros instead of
     ''' ending the summary. Every walk recurses except for Ρ, which stays at the top level.
@@ -235,7 +235,7 @@ Partial Public Class ImportResultsForm
                     If FileUtilities.__n83b6b06d24f382813d6cd25f(Filter) Then
                         dcfileCount = FileUtilities.__n60376d5b105393ac95f9cda1(Filter)
                     Else
-                        s = FileUtilities.M8HqY(Filter, SearchOption.AllDirectories, dcfileCount).Count
+                        s = FileUtilities.EnumerateFiles(Filter, SearchOption.AllDirectories, dcfileCount).Count
                         total = DirectoryCounter.IL1sN(Filter, SearchOption.AllDirectories).Count
                     End If
 
@@ -245,7 +245,7 @@ Partial Public Class ImportResultsForm
                     total = 0
 
                 Case ResourceStrings.Ο()
-                    s = FileUtilities.M8HqY(Filter, SearchOption.AllDirectories, dcfileCount).Count
+                    s = FileUtilities.EnumerateFiles(Filter, SearchOption.AllDirectories, dcfileCount).Count
                     total = 0
 
                 Case ResourceStrings.Μ()
@@ -256,7 +256,7 @@ Partial Public Class ImportResultsForm
 
                 Case ResourceStrings.Ρ()
 
-                    s = FileUtilities.M8HqY(Filter, SearchOption.TopDirectoryOnly, dcfileCount).Count
+                    s = FileUtilities.EnumerateFiles(Filter, SearchOption.TopDirectoryOnly, dcfileCount).Count
                     total = 0
 
                 Case Else

@@ -304,7 +304,7 @@ Namespace FileSystemUtilities
 
         ''' <summary>The files directly in a folder; their bytes are added up in totalSize.</summary>
         Public Shared Function EnumerateFiles(ByVal path As String, ByRef totalSize As Long) As List(Of String)
-            Return M8HqY(path, SearchOption.TopDirectoryOnly, totalSize)
+            Return EnumerateFiles(path, SearchOption.TopDirectoryOnly, totalSize)
         End Function
 
         Public Shared Function IsHidden(ByVal path As String) As Boolean

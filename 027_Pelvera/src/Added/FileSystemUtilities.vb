@@ -22,7 +22,7 @@ Namespace FileSystemUtilities
         End Function
 
         ''' <summary>The files under a folder; their bytes are added up in totalSize.</summary>
-        Public Shared Function M8HqY(ByVal path As String, ByVal searchOption As SearchOption, ByRef totalSize As Long) As List(Of String)
+        Public Shared Function EnumerateFiles(ByVal path As String, ByVal searchOption As SearchOption, ByRef totalSize As Long) As List(Of String)
             Dim files As New List(Of String)(Directory.EnumerateFiles(path, "*", searchOption))
             For Each file As String In files
                 totalSize += New FileInfo(file).Length
