@@ -9,7 +9,7 @@
 ' - the form's fields: operationalRequestDispatcher (the task's content source it is opened for), coreRemoteSite,
 '   siteConnection, selectedLibrary;
 ' - ProfileHelper.GetCredentials = a stored profile's network credential, CredentialLookup.SplitUserName =
-'   DOMAIN\account split (J9x9u).
+'   DOMAIN\account split (SplitUserAndDomain).
 Imports System.Runtime.CompilerServices
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
@@ -97,7 +97,7 @@ Namespace AppEnvironmentHost
 
     Partial Public NotInheritable Class CredentialLookup
         Public Shared Sub SplitUserName(ByVal profileName As String, ByRef accountName As String, ByRef domain As String)
-            J9x9u(profileName, accountName, domain)
+            SplitUserAndDomain(profileName, accountName, domain)
         End Sub
     End Class
 

@@ -52,13 +52,13 @@ Namespace AppEnvironmentHost
 
     Partial Public NotInheritable Class CredentialLookup
         ''' <summary>Splits a profile's user name into account and domain (DOMAIN\account).</summary>
-        Public Shared Function J9x9u(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
+        Public Shared Function SplitUserAndDomain(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
             Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(profileName, accountName, domain)
         End Function
 
-        ''' <summary>LoginForm's name of the same split (J9x9u).</summary>
+        ''' <summary>LoginForm's name of the same split (SplitUserAndDomain).</summary>
         Public Shared Function GetUserNameAndDomain(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
-            Return J9x9u(profileName, accountName, domain)
+            Return SplitUserAndDomain(profileName, accountName, domain)
         End Function
     End Class
 

@@ -40,7 +40,7 @@ Public Class CredentialsForm
                 ' Otherwise the profile name is resolved to an account and domain and paired with
                 ' the typed password; if that lookup fails, execution falls through to the logged
                 ' fallback.
-                If AppEnvironmentHost.CredentialLookup.J9x9u(ProfileList.Text, accountName, domain) Then
+                If AppEnvironmentHost.CredentialLookup.SplitUserAndDomain(ProfileList.Text, accountName, domain) Then
                     Return New NetworkCredential(accountName, password, domain)
                 End If
             End If
