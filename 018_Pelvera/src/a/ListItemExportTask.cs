@@ -42,13 +42,13 @@ namespace a {
                 // still set, so this folder starts with the threshold-safe exporter and never runs
                 // the handler's own query.
                 if (vj.jt.dbd) {
-                    J1FBt = CreateThresholdSafeExporter();
+                    itemExporter = CreateThresholdSafeExporter();
                     return;
                 }
                 // Replaces the query set just above; the value from bo.ҳ() stays in
                 // ThresholdSafeQuery for a later switch.
                 vi.Query = vl.GetQueryString();
-                J1FBt = new ListItemExportTask.QueryItemExporter(vl);
+                itemExporter = new ListItemExportTask.QueryItemExporter(vl);
             }
             
             public bool CollectFolderOnly {
@@ -137,7 +137,7 @@ namespace a {
             /// </summary>
             public void OnCollect(RequestResult result) {
                 try {
-                    J1FBt.OnExport((object)result as ListItemRequestResult);
+                    itemExporter.OnExport((object)result as ListItemRequestResult);
                 } catch (Exception ex) {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.қ(), bo.Ҝ(), ex.Message);
                 }
@@ -150,11 +150,11 @@ namespace a {
                         return;
                     case NotificationEventType.ThresholdExceeded:
                         // The exact type is compared, so the switch happens only once; after it,
-                        // J1FBt is already a FallbackItemExporter and later threshold events are
+                        // itemExporter is already a FallbackItemExporter and later threshold events are
                         // ignored.
-                        bool flag = typeof(ListItemExportTask.QueryItemExporter).Equals(J1FBt.GetType());
+                        bool flag = typeof(ListItemExportTask.QueryItemExporter).Equals(itemExporter.GetType());
                         if (flag) {
-                            J1FBt = CreateThresholdSafeExporter();
+                            itemExporter = CreateThresholdSafeExporter();
                             // Persisted on the shared task state, so requests built afterwards
                             // start in threshold-safe mode from their constructor.
                             vj.jt.dbd = true;
