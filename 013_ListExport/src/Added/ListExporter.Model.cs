@@ -44,7 +44,7 @@ namespace __n9571a7e38acef1757c493517
         /// <summary>The folder's id (empty for a web's root).</summary>
         public Guid gXBce() { return _folder == null ? Guid.Empty : UniqueIds.From(_folder.ListItemProperties); }
         /// <summary>The folder's name.</summary>
-        public string GVDnH() { return _folder == null ? string.Empty : _folder.Name; }
+        public string GetName() { return _folder == null ? string.Empty : _folder.Name; }
         /// <summary>The web node the folder is in.</summary>
         public ListNode __na9c51d66dec2fd0f9b7d6684() { return new ListNode(_web); }
         /// <summary>The sub-folders.</summary>

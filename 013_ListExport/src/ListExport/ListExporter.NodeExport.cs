@@ -156,7 +156,7 @@ namespace ListExport
             {
                 // The folder path is always combined with the node name, unlike ExportListNode,
                 // which does this only when CreateRootFolder is set.
-                strrootfolder = System.IO.Path.Combine(strrootfolder, d.GVDnH());
+                strrootfolder = System.IO.Path.Combine(strrootfolder, d.GetName());
 
                 if (ExportSettings.FileOptions.ExportPhysicalFile == true && !FileSystemHelpers.DirectoryHelper.wl(strrootfolder))
                 {

@@ -540,7 +540,7 @@ namespace ListExport
                 }
                 // The path is extended before the include check, so children of an excluded web
                 // still get this web's folder segment in their paths.
-                exportPath = System.IO.Path.Combine(exportPath, web.GVDnH());
+                exportPath = System.IO.Path.Combine(exportPath, web.GetName());
                 if (includeWeb)
                 {
                     // Unlike ExportSiteTree, a failure creating the folder here is not caught
