@@ -130,7 +130,7 @@ namespace Pelvera.SharePoint.Core
             private string fileServerRelativeUrl;
             private Guid fileUniqueId;
             // The raw values of the fields that GetMetadataAsync read last.
-            private Dictionary<SPFieldCache, string> pT4ah;
+            private Dictionary<SPFieldCache, string> lastFieldValues;
             // The item's properties as the list answer gave them (LoadProperties).
             private XPathNavigator nfUR5;
             private RestClient _client;

@@ -25,7 +25,7 @@ namespace Pelvera.SharePoint.Core
                 {
                     return this.GetFilePropertiesAsync();
                 }, System.Threading.LazyThreadSafetyMode.PublicationOnly);
-                pT4ah = new Dictionary<SPFieldCache, string>();
+                lastFieldValues = new Dictionary<SPFieldCache, string>();
             }
             public void LoadProperties(XPathNavigator navigator)
             {
@@ -276,12 +276,12 @@ namespace Pelvera.SharePoint.Core
                         // and the entries gathered so far are returned.
                         values.Add(fieldInfo, fieldValue);
                     }
-                    // pT4ah is rebuilt from this call's values only, so it holds just the fields
+                    // lastFieldValues is rebuilt from this call's values only, so it holds just the fields
                     // requested most recently.
-                    pT4ah.Clear();
+                    lastFieldValues.Clear();
                     foreach (var pair in values)
                     {
-                        this.pT4ah.Add(pair.Key, pair.Value.Value);
+                        this.lastFieldValues.Add(pair.Key, pair.Value.Value);
                     }
                 }
                 catch (Exception ex)
