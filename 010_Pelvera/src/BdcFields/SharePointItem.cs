@@ -1535,7 +1535,7 @@ namespace BdcFields
         private void LoadFolders()
         {
             folderInfo = new FolderData();
-            context.Authenticator.ana(this, out folderInfo.adp, out folderInfo.ioA4Z);
+            context.Authenticator.ana(this, out folderInfo.adp, out folderInfo.files);
         }
 
         private void LoadChildItems()

@@ -90,11 +90,11 @@ namespace BdcFields
         }
     }
 
-    /// <summary>The sub-folders (adp) and files (ioA4Z) of an item, as RemoteAuthenticator's listing fills them.</summary>
+    /// <summary>The sub-folders (adp) and files (files) of an item, as RemoteAuthenticator's listing fills them.</summary>
     public partial class FolderData : System.IDisposable
     {
         internal System.Collections.Generic.List<SharePointItem> adp;
-        internal System.Collections.Generic.List<RemoteDocument> ioA4Z;
+        internal System.Collections.Generic.List<RemoteDocument> files;
 
         /// <summary>The sub-folders (SharePointItem.ChildItems).</summary>
         internal System.Collections.ObjectModel.ReadOnlyCollection<SharePointItem> dci
@@ -108,9 +108,9 @@ namespace BdcFields
             {
                 adp.Clear();
             }
-            if (ioA4Z != null)
+            if (files != null)
             {
-                ioA4Z.Clear();
+                files.Clear();
             }
         }
     }
