@@ -1155,7 +1155,7 @@ namespace ListUpdaterEngine
             this.je = logDataSet.ExportLibraryPair;
 
             libraryTable = logDataSet.Library;
-            UwP4Y = logDataSet.AssociatedField;
+            _associatedFieldTable = logDataSet.AssociatedField;
             lOsF0Z = logDataSet.ContentType;
             this.jf = logDataSet.LibraryColumn;
             this.jg = logDataSet.ExternalContentType;

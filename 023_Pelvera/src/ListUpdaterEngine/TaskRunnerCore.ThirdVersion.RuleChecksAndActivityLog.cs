@@ -856,7 +856,7 @@ namespace ListUpdaterEngine
 
             gt = logDataSet.ExportLibraryPair;
             libraryTable = logDataSet.Library;
-            UwP4Y = logDataSet.AssociatedField;
+            _associatedFieldTable = logDataSet.AssociatedField;
             lOsF0Z = logDataSet.ContentType;
             gu = logDataSet.LibraryColumn;
             gv = logDataSet.ExternalContentType;
@@ -1072,7 +1072,7 @@ namespace ListUpdaterEngine
                                 cabitem = fp.lzLcFZ[item];
                                 if (cabitem != null)
                                 {
-                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
+                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
                                 }
                                 else
                                 {
@@ -1086,7 +1086,7 @@ namespace ListUpdaterEngine
                                     // This logs a failed rule item and overwrites ResultNumber, gz, hd,
                                     // ha and ResultRemarks for the current item.
                                     A0qkz(e.__na125081a0ea7a5c88b26f709(), item.ColumnName, "");
-                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
+                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
                                 }
 
                             }
@@ -1096,7 +1096,7 @@ namespace ListUpdaterEngine
                             }
                             finally
                             {
-                                UwP4Y.AcceptChanges();
+                                _associatedFieldTable.AcceptChanges();
                             }
 
                         }
