@@ -13,7 +13,7 @@ Namespace App.Lists
     Public Class FolderTreeNode
         Inherits SPTreeNode
 
-        Public SiteCollectionUrl, jtp, jtq, jtr, jts, IconIndex, ReBTH As String
+        Public SiteCollectionUrl, jtp, jtq, jtr, jts, IconIndex, StorageSize As String
         Public Enabled As Boolean = True
         Private ReadOnly _values As List(Of String)
 
@@ -190,7 +190,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ghR9EZ = title
             iye = url
             VZR1fZ = location
-            ReBTH = storage
+            StorageSize = storage
             iyf = total
             iyg = traversed
             iyh = pageCount
@@ -199,7 +199,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Public ReadOnly Property ghR9EZ As String
         Public ReadOnly Property iye As String
         Public ReadOnly Property VZR1fZ As String
-        Public ReadOnly Property ReBTH As Long
+        Public ReadOnly Property StorageSize As Long
         Public ReadOnly Property iyf As Integer
         Public ReadOnly Property iyg As Integer
         Public ReadOnly Property iyh As Integer

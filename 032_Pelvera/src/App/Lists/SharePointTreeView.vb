@@ -1494,7 +1494,7 @@ Namespace App.Lists
                     _siteUrl = pagingResult.iye
                     _displayTitle = _name
                     _location = pagingResult.VZR1fZ
-                    _storageSize = CStr(pagingResult.ReBTH)
+                    _storageSize = CStr(pagingResult.StorageSize)
                     ' Runs on the tree's thread through Invoke. A zero iyf keeps the total already
                     ' known instead of overwriting it with 0.
                     _tree.Invoke(New PagingUpdateDelegate(Sub() _tree.SetTotalUserCount(CInt(IIf(Not (pagingResult.iyf = 0), pagingResult.iyf, _tree.TotalUserCount)))))
@@ -1508,7 +1508,7 @@ Namespace App.Lists
                     _newNode.SiteCollectionUrl = _siteUrl
                     _newNode.ToolTipText = ResourceStrings.fhb() & _siteUrl & ResourceStrings.fmk() & _name & ResourceStrings.fml() & _displayTitle & ResourceStrings.fmm() & _location
                     _newNode.QX183(SPTreeNodeType.OneDrivePersonalSites)
-                    _newNode.ReBTH = _storageSize
+                    _newNode.StorageSize = _storageSize
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
                         _tree.DetailView.AddItem(_newNode)
