@@ -41,7 +41,7 @@ namespace a
                             // A field found under bo.bnr() means the date comes from that list
                             // item property. If no field is found, the folder's own TimeCreated is
                             // used instead.
-                            if (jt.E8jkU.TryGetValue(bo.bnr(), out createdField))
+                            if (jt.SystemFields.TryGetValue(bo.bnr(), out createdField))
                             {
                                 // A null field or a null property value skips the parse entirely,
                                 // which leaves hc unchanged and records no message.
@@ -236,7 +236,7 @@ namespace a
                         case Pelvera.XPlica.SystemDateUpdateOptions.ColumnValue:
                             Pelvera.SharePoint.Remoting.SPField modifiedField = null;
 
-                            if (jt.E8jkU.TryGetValue(bo.bnu(), out modifiedField))
+                            if (jt.SystemFields.TryGetValue(bo.bnu(), out modifiedField))
                             {
                                 if (modifiedField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null)
                                 {
@@ -410,7 +410,7 @@ namespace a
                         case Pelvera.XPlica.SystemDateUpdateOptions.ColumnValue:
                             Pelvera.SharePoint.Remoting.SPField lastUpdatedField = null;
 
-                            if (jt.E8jkU.TryGetValue(bo.bnj(), out lastUpdatedField))
+                            if (jt.SystemFields.TryGetValue(bo.bnj(), out lastUpdatedField))
                             {
                                 if (lastUpdatedField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(lastUpdatedField.InternalName)] != null)
                                 {
@@ -734,7 +734,7 @@ namespace a
 
                             // When no field is found under bo.aus(), createdDateUtc copies createdDate as it
                             // stands on entry. Nothing is read from the server.
-                            if (jt.E8jkU.TryGetValue(bo.aus(), out createdField))
+                            if (jt.SystemFields.TryGetValue(bo.aus(), out createdField))
                             {
                                 if (createdField != null && (itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)] != null))
                                 {
@@ -897,7 +897,7 @@ namespace a
 
                             // When no field is found under bo.aut(), hb copies the current ha.
                             // Nothing is read from the server.
-                            if (jt.E8jkU.TryGetValue(bo.aut(), out modifiedField))
+                            if (jt.SystemFields.TryGetValue(bo.aut(), out modifiedField))
                             {
                                 if (modifiedField != null && (itemPropertyValues[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null))
                                 {
