@@ -430,11 +430,11 @@ namespace ListUpdaterEngine
                         // user.
                         folderClientContext.ExecuteQuery();
 
-                        // The library settings and the live list settings are captured as JN2Mh
+                        // The library settings and the live list settings are captured as SPListSettings
                         // snapshots before any change; updates go ahead only when ol reports they
                         // match.
-                        JN2Mh fLibrarySettings = new JN2Mh(gr);
-                        JN2Mh fListSeettings = new JN2Mh(folderList);
+                        SPListSettings fLibrarySettings = new SPListSettings(gr);
+                        SPListSettings fListSeettings = new SPListSettings(folderList);
                         if (fLibrarySettings.ol(fListSeettings))
                         {
                             // Records whether the approval status was already written during the
@@ -597,7 +597,7 @@ namespace ListUpdaterEngine
 
                             // A new snapshot is compared with the library settings; a mismatch
                             // means the restore did not take effect and is only logged.
-                            JN2Mh fListSettingsRvtr = new JN2Mh(folderList);
+                            SPListSettings fListSettingsRvtr = new SPListSettings(folderList);
                             if (fLibrarySettings.ol(fListSettingsRvtr) == false)
                             {
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateFileMetadata", "6621", "EntityRestore", "DEBUG : Entity Restore failed due to Metadata update.");
@@ -770,7 +770,7 @@ namespace ListUpdaterEngine
 		/// <summary>
         /// Method used to check ErrorNumber parameter and increment the error count
         /// </summary>
-        public void sLX8l()
+        public void IncrementErrorCount()
         {
             try
             {
@@ -852,7 +852,7 @@ namespace ListUpdaterEngine
                         // Persist error log when it have error messages
                         this.WriteError();
                         // increment error counter for resumption control
-                        this.sLX8l();
+                        this.IncrementErrorCount();
                     }
                     // Status "1300" is reported through nk, then the error columns are cleared so
                     // the next record does not carry this row's errors.
@@ -1155,7 +1155,7 @@ namespace ListUpdaterEngine
             this.je = logDataSet.ExportLibraryPair;
 
             libraryTable = logDataSet.Library;
-            UwP4Y = logDataSet.AssociatedField;
+            _associatedFieldTable = logDataSet.AssociatedField;
             lOsF0Z = logDataSet.ContentType;
             this.jf = logDataSet.LibraryColumn;
             this.jg = logDataSet.ExternalContentType;

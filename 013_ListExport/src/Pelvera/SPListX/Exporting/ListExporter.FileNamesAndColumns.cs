@@ -759,7 +759,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// Create the metadata columns.
-					MetadataFileWriter.B9bLt(ColumnSet.bns.GetEnumerator());
+					MetadataFileWriter.AddColumnHeaders(ColumnSet.bns.GetEnumerator());
 				}
 				catch (ApplicationException appEx)
 				{
@@ -1050,9 +1050,9 @@ namespace Pelvera.SPListX.Exporting
 			{
 				#region Check and customize the lookup values
 				if (string.Equals(columnData.fPbqP, be.З()) && !string.IsNullOrEmpty(
-					columnScope.yo.EI1Cm()))
+					columnScope.yo.GetTypeAsString()))
 				{
-					columnData.fPbqP = columnScope.yo.EI1Cm();
+					columnData.fPbqP = columnScope.yo.GetTypeAsString();
 				}
 				#endregion Check and customize the lookup values
 
