@@ -93,6 +93,7 @@ Namespace My
                 flag = True
             Catch ex As Exception
                 flag = False
+                MessageBox.Show(ex.Message, Pelvera.Windows.Application.Usage.Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             Return flag
         End Function
