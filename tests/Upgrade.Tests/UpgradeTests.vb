@@ -76,7 +76,7 @@ Public Class UpgradeTests
 
         Dim completion As New Completion()
         Dim page As New Global.Upgrade.UpgradeProgressView("Progress", options, completion)
-        ' StartUpgrade runs the page's work on a thread of its own.
+        ' StartUpgrade calls RunUpgradeThread, which starts the page's worker; here it is called on a thread of its own.
         Dim worker As New Thread(AddressOf page.RunUpgradeThread)
         worker.Start()
         Assert.True(completion.Performed.Wait(TimeSpan.FromMinutes(2)), "the upgrade did not finish")

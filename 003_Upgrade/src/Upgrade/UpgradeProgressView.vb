@@ -87,8 +87,7 @@ Namespace Upgrade
                 ' Repaints now so the bar appears before the UI thread returns to the message
                 ' loop.
                 Me.Refresh()
-                Dim myThread As New System.Threading.Thread(AddressOf RunUpgradeThread)
-                myThread.Start()
+                RunUpgradeThread()
             Catch ex As Exception
                 Dim errMessage As String = String.Empty
                 If Not ex.InnerException Is Nothing Then
@@ -107,7 +106,7 @@ Namespace Upgrade
                 Throw New ApplicationException("Error while creating a Folder Page.", ex)
             Finally
                 mblnSupportsBack = False
-                mblnSupportsFinish = True
+                mblnSupportsFinish = Not UpgradeWorker.IsBusy
             End Try
         End Sub
 
@@ -150,9 +149,10 @@ Namespace Upgrade
                 ' One failing task ends the loop and skips the naming rule upgrade; the log
                 ' carries the task in progress at that point.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Error", "Pelvera.DocKIT.Window", mstrTaskName, ex.Message)
+                Throw
             Finally
-                ' The table is stored even after a failure, so the report shows the rows gathered
-                ' so far.
+                ' The table is stored even after a failure; the failure itself reaches
+                ' RunWorkerCompleted, which shows it instead of the report.
                 mobjOptions._resultTable = lobjTaskUpgrader.ReportTable
             End Try
         End Sub
@@ -173,9 +173,13 @@ Namespace Upgrade
         Private Sub UpgradeWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles UpgradeWorker.RunWorkerCompleted
             If Not e.Error Is Nothing Then
                 MessageBox.Show(e.Error.Message)
+                mblnSupportsFinish = True
+                Navigator.SendInvalidateRequest(Me)
             ElseIf e.Cancelled Then
                 mblnSupportsCancel = False
                 UpgradeProgressBar.Value = 100
+                mblnSupportsFinish = True
+                Navigator.SendInvalidateRequest(Me)
             Else
                 UpgradeProgressBar.Visible = True
                 mblnSupportsBack = False
