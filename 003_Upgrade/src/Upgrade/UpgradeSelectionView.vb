@@ -86,12 +86,14 @@ Friend Class UpgradeSelectionView
                 ' tasks.
                 upgrade._outputFolder = treesDirectory
                 ItemsGridView.Rows.Clear()
+                If treeDirectories IsNot Nothing Then
                 For Each dirpath In treeDirectories
                     dirName = New IO.DirectoryInfo(dirpath).Name
                     ' Rows start ticked; the upgraded name is the folder name plus _footer, so
                     ' "Alpha" with a footer of "_new" shows "Alpha_new".
                     ItemsGridView.Rows.Add(True, dirName, dirName + upgrade._footer)
                 Next
+                End If
             End If
         Catch ex As Exception
             ' Errors are only logged, so the page still opens with whatever rows were added.
