@@ -74,7 +74,7 @@ Public Class xplicaWebSsoProxy
                 End If
             End Try
         End If
-        If (Not isSuccess) Then
+        If (Not isSuccess) AndAlso (siteUrl IsNot Nothing) Then
             'this site is probably not on the right domain or has some other issue. It is either way an invalid site
             m_SiteActivities(siteUrl.ToLower) = New SiteActivity(Pelvera.XPlica.UIManagement.SiteStatus.NonSPSite, DateTime.UtcNow)
         End If
@@ -113,7 +113,7 @@ Public Class xplicaWebSsoProxy
 
             End Try
         End If
-        If (Not isSuccess) Then
+        If (Not isSuccess) AndAlso (siteUrl IsNot Nothing) Then
             'this site is not on the right domain. It is either way an invalid site
             m_SiteActivities(siteUrl.ToLower) = New SiteActivity(Pelvera.XPlica.UIManagement.SiteStatus.NonSPSite, DateTime.UtcNow, loginUrl)
         End If
