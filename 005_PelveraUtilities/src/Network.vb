@@ -187,7 +187,7 @@ Public Shared Function ConvertSidToStringSid(ByVal pSID As Byte(), ByRef ptrSid 
 
     End Function
     <DllImport("netapi32.dll", CharSet:=CharSet.Unicode)> _
-    Private Shared Function NetApiBufferFree(ByRef BufPtr As IntPtr) As Int64
+    Private Shared Function NetApiBufferFree(ByVal BufPtr As IntPtr) As Int64
 
     End Function
 
@@ -270,7 +270,7 @@ Public Class WKSTA_INFO_100
                     For i = 0 To entriesRead - 1
                         servers = CType(Marshal.PtrToStructure(pBuffer, GetType(SERVER_INFO_100)), SERVER_INFO_100)
                         DomainNames(i) = servers.sv100_name
-                        pBuffer = CType(pBuffer.ToInt32 + Marshal.SizeOf(servers), IntPtr)
+                        pBuffer = CType(pBuffer.ToInt64 + Marshal.SizeOf(servers), IntPtr)
 
                     Next i
                 Catch ex As Exception
@@ -334,13 +334,15 @@ Public Class WKSTA_INFO_100
         Dim retValue As Int32
         Dim preferedMax As Int32 = -1
         Dim level As Int32 = 101
+        Dim domainPtr As IntPtr = IntPtr.Zero
 
         Try
 
 
             buffer = New IntPtr()
             ' The domain name is passed as an unmanaged copy made by StringToHGlobalAuto.
-            retVal = NetServerEnum(servername, level, buffer, preferedMax, entriesRead, totalEntries, ServerType, Marshal.StringToHGlobalAuto(DomainName), IntPtr.Zero)
+            domainPtr = Marshal.StringToHGlobalAuto(DomainName)
+            retVal = NetServerEnum(servername, level, buffer, preferedMax, entriesRead, totalEntries, ServerType, domainPtr, IntPtr.Zero)
             If ((retVal = ERROR_SUCCESS) OrElse (retVal = ERROR_MORE_DATA)) Then
                 Try
                     Array.Resize(ServerNames, entriesRead)
@@ -353,7 +355,7 @@ Public Class WKSTA_INFO_100
 
                         ' The stride is Marshal.SizeOf of the structure, so the field layout must
                         ' match the native SERVER_INFO_101 exactly.
-                        pBuffer = CType(pBuffer.ToInt32 + Marshal.SizeOf(servers), IntPtr)
+                        pBuffer = CType(pBuffer.ToInt64 + Marshal.SizeOf(servers), IntPtr)
 
                     Next i
                 Catch ex As Exception
@@ -375,6 +377,7 @@ Public Class WKSTA_INFO_100
         End Try
 
 
+        Marshal.FreeHGlobal(domainPtr)
         Return retValue
     End Function
 
@@ -421,10 +424,10 @@ Public Class WKSTA_INFO_100
             If ((dwRetVal = NO_ERROR) OrElse (dwRetVal = ERROR_MORE_DATA)) Then
                 Dim lpItem As System.IntPtr
                 Dim type As Type
-                Dim lpItem2 As Int32
+                Dim lpItem2 As Int64
                 type = GetType(SHARE_INFO_1)
                 nStructSize = Marshal.SizeOf(type)
-                lpItem2 = bufPtr.ToInt32
+                lpItem2 = bufPtr.ToInt64
                 shareList = New List(Of String)
                 ' If the call returns ERROR_MORE_DATA, only the dwEntriesRead entries in the
                 ' buffer are scanned. The rest are not fetched.
@@ -434,12 +437,13 @@ Public Class WKSTA_INFO_100
                     shi1 = CType(Marshal.PtrToStructure(lpItem, type), SHARE_INFO_1)
 
                     ' SHARES_ALL and SHARES_VISIBLE_HIDDEN_ADMIN_SPECIAL both return every entry.
-                    ' SHARES_VISIBLE, SHARES_HIDDEN and SHARES_VISIBLE_HIDDEN all keep only
-                    ' entries whose type is 0.
+                    ' SHARES_VISIBLE, SHARES_HIDDEN and SHARES_VISIBLE_HIDDEN keep only entries
+                    ' whose type is 0; SHARES_HIDDEN keeps those named with a trailing "$",
+                    ' SHARES_VISIBLE the others.
                     If ((SharedType = ShareFolderType.SHARES_ALL) Or (SharedType = ShareFolderType.SHARES_VISIBLE_HIDDEN_ADMIN_SPECIAL)) Then
                         shareList.Add(shi1.netname)
                     ElseIf ((SharedType = ShareFolderType.SHARES_VISIBLE) Or (SharedType = ShareFolderType.SHARES_HIDDEN) Or (SharedType = ShareFolderType.SHARES_VISIBLE_HIDDEN)) Then
-                        If (shi1.FShareType = 0) Then
+                        If (shi1.FShareType = 0 AndAlso (SharedType = ShareFolderType.SHARES_VISIBLE_HIDDEN OrElse (SharedType = ShareFolderType.SHARES_HIDDEN) = shi1.netname.EndsWith("$"))) Then
                             shareList.Add(shi1.netname)
                         End If
                     ElseIf ((SharedType = ShareFolderType.SHARES_ADMIN) And CType(shi1.FShareType, Int64) = CType(-2147483648, Int64)) Then
@@ -555,8 +559,9 @@ Public Class WKSTA_INFO_100
                     ' skipped silently.
                     If (ConvertSidToStringSid(bytesSid, ptrSID)) Then
                         strid = Marshal.PtrToStringAuto(ptrSID)
+                        Marshal.FreeHGlobal(ptrSID)
 
-                        ConvertSidToStringSid(bytesSid, ptrSID)
+                        If ConvertSidToStringSid(bytesSid, ptrSID) Then Marshal.FreeHGlobal(ptrSID)
 
                         Dim sid1 As SecurityIdentifier = New SecurityIdentifier(strid)
                         Dim accounttype As String = ""
@@ -579,8 +584,8 @@ Public Class WKSTA_INFO_100
                         If (String.Equals(dacl.Header.AceType.ToString, "0", StringComparison.InvariantCultureIgnoreCase)) Then
                             ' The key is the account name that TranslateAccountSid writes into its
                             ' username argument. Dictionary.Add throws on a repeated key; the
-                            ' empty Catch below swallows that, so the caller gets the entries
-                            ' added before the repeat.
+                            ' Catch below puts that in errorMessage, and the caller gets the
+                            ' entries added before the repeat.
                             retVal.Add(accounttype.ToLower.Trim, strPermissions)
                         End If
                     End If
@@ -602,7 +607,11 @@ Public Class WKSTA_INFO_100
 
             End If
         Catch ex As Exception
+            errorMessage = ex.Message
         Finally
+            If (IntPtr.Zero <> result) Then
+                NetApiBufferFree(result)
+            End If
         End Try
 
         Return retVal
@@ -649,10 +658,10 @@ Public Class WKSTA_INFO_100
             If ((dwRetVal = NO_ERROR) OrElse (dwRetVal = ERROR_MORE_DATA)) Then
                 Dim lpItem As System.IntPtr
                 Dim type As Type
-                Dim lpItem2 As Int32
+                Dim lpItem2 As Int64
                 type = GetType(SHARE_INFO_2)
                 nStructSize = Marshal.SizeOf(type)
-                lpItem2 = bufPtr.ToInt32
+                lpItem2 = bufPtr.ToInt64
                 shareList = New List(Of String)
                 While ((i < dwEntriesRead))
                     lpItem = New System.IntPtr(lpItem2)
