@@ -244,7 +244,7 @@ Namespace ActivityLogViewer
                         Dim objLastMergedDate As DateTime
                         Dim objMergeHistoryFrm As New ResultDialog()
 
-                        objMergeHistoryFrm.SetAllListName(CType(objCurrentAllListModel, IExportOptions).WorkSpace())
+                        objMergeHistoryFrm.SetAllListName(mstrAllListName)
                         objMergeHistoryFrm.SetSpreadSheetType(CType(objCurrentAllListModel, IExportOptions).SpreadSheetType())
                         ' The content source depends on the spreadsheet type. Excel and HTML use
                         ' the definition file, the design type uses the lookup file, and any other
@@ -282,7 +282,7 @@ Namespace ActivityLogViewer
                         objMergeHistoryFrm.SetSkipFormatting(True)
                         objMergeHistoryFrm.SetTitle(String.Format(Resources2.strMergeHistoryTitleText(), AppSession.CurrentUser(), mstrAllListName))
                         objLastMergedDate = DateTime.Now
-                        DateTime.TryParse(strLastMergeDate, objLastMergedDate)
+                        If Not DateTime.TryParse(strLastMergeDate, objLastMergedDate) Then objLastMergedDate = DateTime.Now
                         objMergeHistoryFrm.SetLastMergeDate(objLastMergedDate)
                         objMergeHistoryFrm.ShowDialog()
                     End If
