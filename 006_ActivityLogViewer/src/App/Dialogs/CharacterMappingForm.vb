@@ -13,6 +13,7 @@ Public Class CharacterMappingForm
 
     Private Sub NewProfile_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewProfile_Button.Click
         CharacterMappingNameTextBox.Text = ""
+        CharacterMappingNameTextBox.Tag = ""
         CharacterMappingNameTextBox.ReadOnly = False
         ' The profile list stays disabled while editing so a selection change cannot overwrite the
         ' editor. Save or Cancel re-enables it.
@@ -165,7 +166,7 @@ Public Class CharacterMappingForm
     End Sub
 
     Private Sub MappingCancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MappingCancel_Button.Click
-        If CharacterMappingNameTextBox.ReadOnly Then
+        If ProfilesListBox.SelectedIndex >= 0 Then
             Call MappingGrid.SetRows(objMappingSetting.FetchProfile(CharacterMappingNameTextBox.Text))
         Else
             Call MappingGrid.ResetMappings()
