@@ -111,10 +111,16 @@ Namespace Tasks
 
             ' The plain application title is shown only when stop is enabled. Otherwise the
             ' evaluation suffix is appended.
+            Dim sTitle As String
             If vbEnableStop Then
-                Me.Text = Product.ApplicationName
+                sTitle = Product.ApplicationName
             Else
-                Me.Text = Product.ApplicationName & Resources2.EvaluationTitleSuffix()
+                sTitle = Product.ApplicationName & Resources2.EvaluationTitleSuffix()
+            End If
+            If Me.InvokeRequired Then
+                Me.Invoke(Sub() Me.Text = sTitle)
+            Else
+                Me.Text = sTitle
             End If
 
             OnProcessStatusUpdate(Resources2.ReadyStatusText())
@@ -339,10 +345,11 @@ Namespace Tasks
                         End If
                         If retrystatus Then
                             ' The retry icon is a 20 x 20 scaled copy of the resource.
-                            Dim bmpCollection As Bitmap = My.Resources.RetryRound
-                            Dim newSize As New Size(20, 20)
-                            Dim retryImage As New Bitmap(bmpCollection, newSize)
-                            objimgstatus = retryImage
+                            Using bmpCollection As Bitmap = My.Resources.RetryRound
+                                Dim newSize As New Size(20, 20)
+                                Dim retryImage As New Bitmap(bmpCollection, newSize)
+                                objimgstatus = retryImage
+                            End Using
                         End If
 
                         Dim showStop As Boolean = False
