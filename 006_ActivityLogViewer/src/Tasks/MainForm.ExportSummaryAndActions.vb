@@ -189,6 +189,12 @@ Namespace Tasks
                                     Next
                                     'this code is added for when multiple time software runs the totalFolders,Files, Fileversions shows wrongly
                                     If type = Resources2.ImportedType() AndAlso statisticsRows.Length > 0 Then
+                                        sumFolders += Folders
+                                        sumFiles += Files
+                                        sumFoldersCreated += FoldersCreated
+                                        sumFilesExported += FilesExported + FilesCreated
+                                        sumFilesIgnored += FilesIgnored
+                                        sumErrors += Errors
                                         totalCounts = New Core.ExportSummary(sumFilesExported, sumFoldersCreated, sumFilesIgnored, 0, sumErrors, 0, False, 0, 0, sumExportedSize, sumTotalSize, sumFiles, sumFolders)
                                         ' These columns show folder counts with a fixed label and
                                         ' no size.
@@ -397,7 +403,7 @@ Namespace Tasks
                     Dim row As DataGridViewRow = LogGrid.Rows(e.RowIndex)
                     ' The usage-limit check must come before the general status-link branch, or
                     ' those cells would open the entry instead of the usage dialog.
-                    If TypeOf column Is DataGridViewLinkColumn And column.Name = Resources2.StatusColumnName() And LogGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString().Trim() = Resources2.UsageLimitText() Then
+                    If TypeOf column Is DataGridViewLinkColumn AndAlso column.Name = Resources2.StatusColumnName() AndAlso LogGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value IsNot Nothing AndAlso LogGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString().Trim() = Resources2.UsageLimitText() Then
                         UsageTracking.UsageSync.Update(False, False)
                         Dim usageDialog As New UsageInformationDialog()
                         usageDialog.ShowDialog()
