@@ -115,7 +115,7 @@ Partial Public Class MainForm
     Private Sub OnBackgroundWorkCompleted(ByVal sender As Object, ByVal e As GridEvents.BackgroundWorkArgs)
         ' Clears the flag set at the start of OnLoadGridLayout.
         isEditFilter = False
-        Cursor.Current = Cursors.WaitCursor
+        Cursor.Current = Cursors.Default
     End Sub
 
     Private Sub OnLoadGridLayout(ByVal sender As Object, ByVal e As GridEvents.LoadArgs)
