@@ -66,7 +66,7 @@ Namespace SiteActivityTracking
             ' A blank URL, a missing result or any exception all end here as a dead record with
             ' the current UTC time, replacing any earlier live one.
             If (Not siteActive) Then
-                siteActivities(siteUrl.ToLower()) = New ActivityRecord With {.Status = SiteStatus.Dead, .LastPulse = DateTime.UtcNow}
+                siteActivities(If(siteUrl, String.Empty).ToLower()) = New ActivityRecord With {.Status = SiteStatus.Dead, .LastPulse = DateTime.UtcNow}
             End If
 
             Return siteActive
@@ -94,7 +94,7 @@ Namespace SiteActivityTracking
             End If
 
             If (Not siteActive) Then
-                siteActivities(siteUrl.ToLower()) = New ActivityRecord With {.Status = SiteStatus.Dead, .LastPulse = DateTime.UtcNow, .SiteUrl = loginUrl}
+                siteActivities(If(siteUrl, String.Empty).ToLower()) = New ActivityRecord With {.Status = SiteStatus.Dead, .LastPulse = DateTime.UtcNow, .SiteUrl = loginUrl}
             End If
 
             Return siteActive
