@@ -72,7 +72,7 @@ Namespace DocKITWebSsoAssistant
 
             ' A failed or throwing check, or an empty or whitespace URL, replaces any earlier
             ' record for the site, and this record carries no login URL.
-            If (Not _siteAccessible) Then
+            If (Not _siteAccessible AndAlso siteUrl IsNot Nothing) Then
                 'we will save last time state activity
                 _siteActivities(siteUrl.ToLower()) = New SiteActivity() With {
                     .Status = SiteStatus.Inactive,
@@ -108,7 +108,7 @@ Namespace DocKITWebSsoAssistant
             End If
 
             ' Unlike IsActive, the inactive record keeps the login URL that was tried.
-            If (Not _loginPageAccessible) Then
+            If (Not _loginPageAccessible AndAlso siteUrl IsNot Nothing) Then
                 'we will save last time state activity
                 _siteActivities(siteUrl.ToLower()) = New SiteActivity() With {
                     .Status = SiteStatus.Inactive,
