@@ -171,6 +171,7 @@ Partial Public Class MainForm
         _elapsedTime = ""
         _remarks = ""
         _activityLogPath = ""
+        _sourceDomainUserName = ""
         _unread = True
         _unlock = False
 
@@ -275,6 +276,7 @@ Partial Public Class MainForm
     Public Sub LoadActivityLogViewerDialog(ByVal controller As IActivityLogController, ByVal viewer As IActivityLogViewer)
         Dim viewerForm As New ActivityLogViewerForm(controller, viewer)
         viewerForm.ShowDialog(Me)
+        viewerForm.Dispose()
         viewerForm = Nothing
     End Sub
 
