@@ -319,10 +319,9 @@ Namespace Forms
 
                                 currentItemCount = 0
 
-                                ' This is the expected number of unclaimed folders. For example,
-                                ' 10 folders with 7 listed names gives 3. The same name listed
-                                ' twice is counted twice.
-                                directoryCount = CInt(otherDirectories.LongCount() - documentList.LongCount())
+                                ' This is the number of folders whose names are not listed. For
+                                ' example, 10 folders of which 7 are listed gives 3.
+                                directoryCount = otherDirectories.Count(Function(folderPath) Not documentList.Contains(folderPath.Substring(folderPath.LastIndexOf(ResourceText.PathSeparator) + 1)))
 
                                 For Each directoryPath As String In otherDirectories
                                     Try
