@@ -232,9 +232,9 @@ Namespace Forms
                     lblStorage.Text = StringTable.StorageSpaceText()
                 Else
                     pgwworkbooks.Maximum = usageQuotaMB
-                    ' totalAttachments is in bytes, and dividing by 1073741824 (1024^3) gives
-                    ' whole GiB, so 3221225472 becomes 3.
-                    pgwworkbooks.Value = totalAttachments / 1073741824
+                    ' totalAttachments is in bytes, and dividing by 1048576 (1024^2) gives
+                    ' MB to match the quota, so 3221225472 becomes 3072.
+                    pgwworkbooks.Value = totalAttachments / 1048576
                     lblStorage.Text = StringTable.UsageQuotaPrefix() & attachmentMS & StringTable.SpaceBeforeSlash() & stringQuotaMB & StringTable.SpaceAfterSlash()
                 End If
                 pgWAQuota.Maximum = licenseAttachments
@@ -262,7 +262,7 @@ Namespace Forms
                     lblStorage.Text = StringTable.StorageSpaceText()
                 Else
                     pgwworkbooks.Maximum = usageQuotaMB
-                    pgwworkbooks.Value = totalAttachments / 1073741824
+                    pgwworkbooks.Value = totalAttachments / 1048576
                     lblStorage.Text = StringTable.UsageQuotaPrefix() & attachmentMS & StringTable.SpaceBeforeSlash() & stringQuotaMB & StringTable.SpaceAfterSlash()
                 End If
                 pgWAQuota.Maximum = licenseAttachments
@@ -391,8 +391,9 @@ Namespace Forms
         End Sub
 
         Private Sub OpenSecondDialog(ByVal sender As Object, ByVal e As EventArgs)
-            Dim spai As ProductInfoDialog = New ProductInfoDialog()
-            spai.ShowDialog(Me)
+            Using spai As ProductInfoDialog = New ProductInfoDialog()
+                spai.ShowDialog(Me)
+            End Using
         End Sub
 
         Private Sub OpenProxySettings(ByVal sender As Object, ByVal e As EventArgs)
@@ -404,27 +405,32 @@ Namespace Forms
                 Dim proxySettings As HttpProxySettings = New HttpProxySettings()
                 proxySettings = XmlFileReader(Of HttpProxySettings).Read(AppEnvironment.ApplicationResourcesPath() & StringTable.ProxySettingsFileName())
                 If Not proxySettings Is Nothing Then
+                    oHPS.Dispose()
                     oHPS = New ProxySettingsDialog(proxySettings)
                 End If
             End If
 
             oHPS.ShowDialog(Me)
+            oHPS.Dispose()
 
         End Sub
 
         Private Sub OpenOptionsDialog(ByVal sender As Object, ByVal e As EventArgs)
-            Dim oOptions As OptionsDialog = New OptionsDialog()
-            oOptions.ShowDialog(Me)
+            Using oOptions As OptionsDialog = New OptionsDialog()
+                oOptions.ShowDialog(Me)
+            End Using
         End Sub
 
         Private Sub OpenReportDialog(ByVal sender As Object, ByVal e As EventArgs)
-            Dim oReport As ReportDialog = New ReportDialog()
-            oReport.ShowDialog(Me)
+            Using oReport As ReportDialog = New ReportDialog()
+                oReport.ShowDialog(Me)
+            End Using
         End Sub
 
         Private Sub OpenHistoryDialog(ByVal sender As Object, ByVal e As EventArgs) Handles deleteButton.Click, moveUpButton.Click, previewButton.Click
-            Dim oHistory As HistoryDialog = New HistoryDialog()
-            oHistory.ShowDialog(Me)
+            Using oHistory As HistoryDialog = New HistoryDialog()
+                oHistory.ShowDialog(Me)
+            End Using
         End Sub
 
         Private Sub OnSectionEleven(ByVal sender As Object, ByVal e As EventArgs)
@@ -594,6 +600,9 @@ Namespace Forms
                                     rowMenu.Items.Add(menuItem)
                                 Next
 
+                                If ActivityGrid.SelectedRows(ActivityGrid.SelectedRows.Count - 1).ContextMenuStrip IsNot Nothing Then
+                                    ActivityGrid.SelectedRows(ActivityGrid.SelectedRows.Count - 1).ContextMenuStrip.Dispose()
+                                End If
                                 ActivityGrid.SelectedRows(ActivityGrid.SelectedRows.Count - 1).ContextMenuStrip = rowMenu
                                 rowMenu.Show(System.Windows.Forms.Cursor.Position)
 
