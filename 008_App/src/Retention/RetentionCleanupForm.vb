@@ -151,7 +151,7 @@ Public Class RetentionCleanupForm
             ' The choices are read once, so every folder in the loop is handled the same way.
             cleanupByRuns = chkRetainByRuns.Checked
             cleanupByDays = chkRetainByDays.Checked
-            Me.Cursor = Cursors.WaitCursor
+            Me.Invoke(New UpdateControlsDelegate(AddressOf SetWaitCursor), New Object() {True})
 
             OnProcessStatusUpdate(CLEANUP_LOG_MESSAGE, 0)
             ' Environment.CurrentDirectory is process-wide.
@@ -198,7 +198,7 @@ Public Class RetentionCleanupForm
 
             OnProcessStatusUpdate(TASK_LOG_CLEANUP_COMPLETE, 0)
             Me.Invoke(objEnabled, New Object() {True})
-            Me.Cursor = Cursors.Default
+            Me.Invoke(New UpdateControlsDelegate(AddressOf SetWaitCursor), New Object() {False})
         End Try
 
     End Sub
@@ -253,6 +253,14 @@ Public Class RetentionCleanupForm
         Return value.ToShortDateString()
     End Function
 
+    Private Sub SetWaitCursor(ByVal state As Boolean)
+        If state Then
+            Me.Cursor = Cursors.WaitCursor
+        Else
+            Me.Cursor = Cursors.Default
+        End If
+    End Sub
+
 #End Region
 
 #Region " Asychronous Process and Status Updates "
@@ -272,9 +280,13 @@ Public Class RetentionCleanupForm
     End Sub
 
     ''' <summary>
-    ''' This runs on whatever thread raised the event.
+    ''' When raised from another thread, this is passed to the form's thread.
     ''' </summary>
     Private Sub OnProcessStatusUpdate_HACK(ByVal sender As Object, ByVal e As StatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
+        If Me.InvokeRequired Then
+            Me.Invoke(New StatusUpdateDelegate(AddressOf OnProcessStatusUpdate_HACK), New Object() {sender, e})
+            Return
+        End If
         lblTaskName.Text = e.GetStatusText()
         lblTaskName.Refresh()
         CleanupProgress.Value = e.GetPercentageCompleted()
@@ -289,6 +301,7 @@ Public Class RetentionCleanupForm
     Private defaultRetainRuns As Int32 = 7
     Private defaultRetainDays As Int32 = 7
     Friend Delegate Sub UpdateControlsDelegate(ByVal state As Boolean)
+    Private Delegate Sub StatusUpdateDelegate(ByVal sender As Object, ByVal e As StatusUpdateEventArgs)
 
 #End Region
 
