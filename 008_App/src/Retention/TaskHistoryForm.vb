@@ -443,8 +443,9 @@ Partial Public Class TaskHistoryForm
             ItemCount = totalTasks
             CompletedItemCount = 0
             TotalItemCount = totalTasks
-            OpenLogFolderButton.Enabled = totalTasks > 0
+            Me.Invoke(New MethodInvoker(Sub() OpenLogFolderButton.Enabled = totalTasks > 0))
             For Each row In rows
+                If taskPopulationCanceled Then Exit For
                 Dim gridDataRow As New DataGridViewRow
                 taskName = CType(row(v.rp()), String)
                 taskType = CType(row(v.rs()), String)
@@ -452,8 +453,7 @@ Partial Public Class TaskHistoryForm
                 startDate = CType(row(v.qa()), DateTime)
 
                 currentTime = CType(row(v.qb()), DateTime)
-                ' Only Hours, Minutes and Seconds are formatted; Hours runs 0 to 23, so a 26-hour
-                ' span shows 2 hours.
+                ' Whole days are folded into the hours, so a 26-hour span shows 26 hours.
                 Dim elapsedTime As TimeSpan = currentTime.Subtract(startDate)
                 ' IIf evaluates both branches; remarks are shown only when the row's Unlock is
                 ' True.
@@ -464,7 +464,7 @@ Partial Public Class TaskHistoryForm
                 ' name, type, start, end, elapsed, remarks, unlock, source user.
                 gridDataRow.CreateCells(TaskHistoryGridView, taskName, taskType, startDate, currentTime,
                                                                         String.Format(v.rt(),
-                                                                                      elapsedTime.Hours,
+                                                                                      elapsedTime.Days * 24 + elapsedTime.Hours,
                                                                                       elapsedTime.Minutes,
                                                                                       elapsedTime.Seconds),
                                                                         remarks,
@@ -480,8 +480,8 @@ Partial Public Class TaskHistoryForm
                     TaskHistoryGridView.Rows.Add(gridDataRow)
                 End If
             Next
-            ' Cancellation only suppresses this message row; its single value fills the first
-            ' column.
+            ' Cancellation stops the loop early and suppresses this message row; its single value
+            ' fills the first column.
             If (Not taskPopulationCanceled) And (TaskHistoryGridView.Rows.Count = 0) Then 'If no entry was added, add a message row to the list
                 GridHelper.AddRow(TaskHistoryGridView, New Object() {v.ru()})
             End If
@@ -490,7 +490,7 @@ Partial Public Class TaskHistoryForm
         Finally
             ' Runs even after an error, so a non-empty grid always has its first row selected.
             If TaskHistoryGridView.Rows.Count > 0 Then
-                TaskHistoryGridView.Rows(0).Selected = True
+                Me.Invoke(New MethodInvoker(Sub() TaskHistoryGridView.Rows(0).Selected = True))
             End If
             GridHelper.LockWindowUpdate(IntPtr.Zero)
             HandleEndOfProcess()
@@ -520,6 +520,7 @@ Partial Public Class TaskHistoryForm
 
             processStatusUpdater.ShowProgress(True)
             For Each row In rows
+                If taskPopulationCanceled Then Exit For
                 taskName = CType(row(v.rp()), String)
                 taskFoundDateTime = CType(row(v.qa()), DateTime)
                 ' mActivityLogPath is overwritten for each row and left at the last one.
