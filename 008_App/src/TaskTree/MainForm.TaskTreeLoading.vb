@@ -161,11 +161,10 @@ Partial Public Class MainForm
                     If IO.Directory.Exists(AppPaths.TaskFolder()) Then
                         Dim directories() As String = IO.Directory.GetDirectories(AppPaths.TaskFolder())
                         Dim count As Integer = 0
-                        ' Folders minus names assigned to any category: 10 folders with 4 assigned
-                        ' names gives 6. Assigned names without a folder, or listed twice, shrink
-                        ' this total, so percentages can pass 100; a total of zero gives an
-                        ' infinite value rather than an exception, because / works in Double.
-                        Dim total As Integer = directories.LongCount() - tasksList.LongCount()
+                        ' Folders whose names no category assigns: 10 folders with 4 of them
+                        ' assigned gives 6. Only such folders are shown, so the count never
+                        ' passes this total, and a total of zero means no row is divided.
+                        Dim total As Integer = directories.LongCount(Function(d) Not tasksList.Contains(d.Substring(d.LastIndexOf(ResourceStrings.PathSeparator()) + 1)))
 
                         For Each taskDirectory As String In directories
                             Try
@@ -491,9 +490,12 @@ Partial Public Class MainForm
             serializer1 = New System.Xml.Serialization.XmlSerializer(GetType(TemplateManager))
             ' An existing templates file at this path is overwritten.
             Metadatastreamwriter1 = New System.IO.StreamWriter(AppPaths.ApplicationPath() & ResourceStrings.MetadataTemplatesFilePath())
-            serializer1.Serialize(Metadatastreamwriter1, template)
-            Metadatastreamwriter1.Flush()
-            Metadatastreamwriter1.Close()
+            Try
+                serializer1.Serialize(Metadatastreamwriter1, template)
+                Metadatastreamwriter1.Flush()
+            Finally
+                Metadatastreamwriter1.Close()
+            End Try
         Catch ex As Exception
             Logger.GetInstance().WriteToLog(ResourceStrings.TemplateLogSource(), ResourceStrings.TaskMetadataTemplateExceptionMessage(), ResourceStrings.MetadataTemplateName(), ex.Message)
         End Try
