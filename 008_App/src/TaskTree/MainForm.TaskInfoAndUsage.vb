@@ -147,10 +147,9 @@ Partial Public Class MainForm
         If AppInfo.CountDaysFromStart Then
           today = DateTime.Today
           today = today.Date
-          ' The count is inclusive, so a start date of today gives 1. This parse uses the current
-          ' culture, while the monthly and annual branch parses the service start date with the
-          ' invariant culture.
-          periodUsed = today.Subtract(DateTime.Parse(UsageService.StartDate())).Days + 1
+          ' The count is inclusive, so a start date of today gives 1. This parse uses the invariant
+          ' culture, as the monthly and annual branch does for the service start date.
+          periodUsed = today.Subtract(DateTime.Parse(UsageService.StartDate(), CultureInfo.InvariantCulture)).Days + 1
         End If
         ' A value of -1 from DataCounter means usage is unknown. The bar then shows a fixed 5 of
         ' 100 with the not-available text.
@@ -159,8 +158,8 @@ Partial Public Class MainForm
           DataTransferredIndicator.SetValue(5)
           DataUsageLabel.Text = ResourceStrings.UsageNotAvailableText()
         Else
-          DataTransferredIndicator.SetMaximum(usedSize)
-          DataTransferredIndicator.SetValue(sizeLimitInBytes / 1073741824.0)
+          DataTransferredIndicator.SetMaximum((sizeLimitInBytes + UsageService.UsedBytes()) / 1048576.0)
+          DataTransferredIndicator.SetValue(UsageService.UsedBytes() / 1048576.0)
           DataUsageLabel.Text = ResourceStrings.DataUsagePrefix() & displaySizeLimit & ResourceStrings.UsageSeparator() & usedSizeDisplay & ResourceStrings.UsageSuffix()
         End If
         PeriodIndicator.SetMaximum(periodLimit)
@@ -187,8 +186,8 @@ Partial Public Class MainForm
           DataTransferredIndicator.SetValue(5)
           DataUsageLabel.Text = ResourceStrings.UsageNotAvailableText()
         Else
-          DataTransferredIndicator.SetMaximum(usedSize)
-          DataTransferredIndicator.SetValue(sizeLimitInBytes / 1073741824.0)
+          DataTransferredIndicator.SetMaximum((sizeLimitInBytes + UsageService.UsedBytes()) / 1048576.0)
+          DataTransferredIndicator.SetValue(UsageService.UsedBytes() / 1048576.0)
           DataUsageLabel.Text = ResourceStrings.DataUsagePrefix() & displaySizeLimit & ResourceStrings.UsageSeparator() & usedSizeDisplay & ResourceStrings.UsageSuffix()
         End If
         PeriodIndicator.SetMaximum(periodLimit)
@@ -322,9 +321,10 @@ Partial Public Class MainForm
   End Sub
 
   Private Sub OnAboutDialogClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
-    Dim aboutDialog As New AboutDialog2
+    Using aboutDialog As New AboutDialog2
 
-    aboutDialog.ShowDialog(Me)
+      aboutDialog.ShowDialog(Me)
+    End Using
   End Sub
 
   Private Sub OnProxySettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProxySettingsToolStripMenuItem.Click
@@ -334,10 +334,12 @@ Partial Public Class MainForm
       Dim proxySettings As New HttpProxySettings
       proxySettings = ConfigFile(Of HttpProxySettings).Load(AppPaths.SettingsFolder() & ResourceStrings.ProxySettingsFileName())
       If proxySettings IsNot Nothing Then
+        proxyDialog.Dispose()
         proxyDialog = New ProxySettingsDialog(proxySettings)
       End If
     End If
     proxyDialog.ShowDialog(Me)
+    proxyDialog.Dispose()
   End Sub
 
   Private Sub OnOptionsDialogClick(ByVal sender As Object, ByVal e As System.EventArgs)
