@@ -370,7 +370,9 @@ Namespace TaskTree
 
                     rect.Width = 15
                     rect.Height = e.Bounds.Height - 5
-                    e.Graphics.FillRectangle(New SolidBrush(retitem.DelimiterColor), rect)
+                    Using delimiterBrush As New SolidBrush(retitem.DelimiterColor)
+                        e.Graphics.FillRectangle(delimiterBrush, rect)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, rect)
 
                     Dim ptb As Brush = SystemBrushes.WindowText
