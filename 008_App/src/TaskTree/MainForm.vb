@@ -472,6 +472,9 @@ Namespace TaskTree
                         End If
                     End Using
                 End If
+            Catch ex As Exception
+                Logger.Instance.WriteToLog(ResourceStrings.LogModuleName, ResourceStrings.LoadCategoriesError, ex.Message)
+            Finally
                 For Each categoryEntry As Object In cbTaskListCategory.Items
                     If CType(categoryEntry, CategoryItem).CategoryName = ResourceStrings.AllCategories Then
                         cbTaskListCategory.SelectedItem = categoryEntry
@@ -479,8 +482,6 @@ Namespace TaskTree
                     End If
                 Next
                 categoryFilterEnabled = True
-            Catch ex As Exception
-                Logger.Instance.WriteToLog(ResourceStrings.LogModuleName, ResourceStrings.LoadCategoriesError, ex.Message)
             End Try
         End Sub
 
