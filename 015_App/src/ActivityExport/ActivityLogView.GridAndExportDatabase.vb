@@ -286,7 +286,7 @@ Partial Public Class ActivityLogView
         Try
             If e.Url.AbsolutePath = StringResources.ItemsToExportPath() OrElse e.Url.AbsolutePath = StringResources.ItemsToExportAltPath() Then
                 e.Cancel = True
-                Dim rec As New SearchRuleEditor.MetadataViewerDialog
+                Using rec As New SearchRuleEditor.MetadataViewerDialog
                 ' Items to export reads the settings saved beside the activity log, not the
                 ' current settings file.
                 tsDefault = Pelvera.SPListX.Exporting.Model.TaskSettings.Load(Me.TaskName, Me.TaskType, Me.ActivityLogPath & StringResources.ActivityLogFileSuffix())
@@ -304,19 +304,21 @@ Partial Public Class ActivityLogView
                 rec.settingname = tsDefault.GetSettingName()
                 rec.ItemsToExportMode = True
                 rec.ShowDialog(CType(CallByName(m_viewHost.View, StringResources.OwnerPropertyName(), CallType.Get), IWin32Window))
+                End Using
             ElseIf e.Url.AbsolutePath = StringResources.MetadataFolderPath() OrElse e.Url.AbsolutePath = StringResources.MetadataFolderAltPath() Then
                 e.Cancel = True
-                Dim rec As New SearchRuleEditor.MetadataViewerDialog
+                Using rec As New SearchRuleEditor.MetadataViewerDialog
                 tsDefault = Pelvera.SPListX.Exporting.Model.TaskSettings.Load(Me.TaskName, Me.TaskType, AppPaths.SettingsFile())
                 tsDefault.EnableSearchCache(True)
                 ' Nothing happens when the metadata folder does not exist.
                 If Directory.Exists(tsDefault.Metadata.MetadataFileExportPath) Then
                     Process.Start(tsDefault.Metadata.MetadataFileExportPath)
                 End If
+                End Using
 
             ElseIf e.Url.AbsolutePath = StringResources.BatchItemsPath() OrElse e.Url.AbsolutePath = StringResources.BatchItemsAltPath() Then
                 e.Cancel = True
-                Dim rec As New SearchRuleEditor.MetadataViewerDialog
+                Using rec As New SearchRuleEditor.MetadataViewerDialog
                 tsDefault = Pelvera.SPListX.Exporting.Model.TaskSettings.Load(Me.TaskName, Me.TaskType, AppPaths.SettingsFile())
                 tsDefault.EnableSearchCache(True)
                 If File.Exists(tsDefault.BatchOptions.BatchFileName) Then
@@ -332,6 +334,7 @@ Partial Public Class ActivityLogView
                 Else
                     MessageBox.Show(String.Format(StringResources.BatchFileMissingFormat(), tsDefault.BatchOptions.BatchFileName), StringResources.BatchFileMissingCaption(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
+                End Using
             ElseIf e.Url.AbsolutePath = StringResources.PublishPath() OrElse e.Url.AbsolutePath = StringResources.PublishAltPath() Then
                 e.Cancel = True
                 Using objPublish As New SearchRuleEditor.PublishDialog(String.Empty)
@@ -359,7 +362,7 @@ Partial Public Class ActivityLogView
                 Directory.CreateDirectory(AppPaths.TempFolder())
             End If
             stream = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(StringResources.LogTemplateResource())
-            fs = New FileStream(fileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+            fs = New FileStream(fileName, FileMode.Create, FileAccess.ReadWrite)
             Dim bw As BinaryWriter = New BinaryWriter(fs)
             If Not bw Is Nothing Then
                 ' VB array bounds are inclusive, so this buffer holds 4097 bytes.
@@ -423,50 +426,73 @@ Partial Public Class ActivityLogView
                 command.CommandText = StringResources.CreateTasksTableCommand()
                 command.ExecuteNonQuery()
                 Dim task As New AccessTableWriter(Me, connString.ToString())
-                ExportTasks(task)
-                task.Dispose()
+                Try
+                    ExportTasks(task)
+                Finally
+                    task.Dispose()
+                End Try
             End If
 
             If dicselection(StringResources.RecycleBinKey()) Then
                 command.CommandText = StringResources.CreateRecycleBinTableCommand()
                 command.ExecuteNonQuery()
                 Dim task As New ExportSummaryWriter(Me, connString.ToString())
-                ExportRecycleBin(task)
-                task.Dispose()
+                Try
+                    ExportRecycleBin(task)
+                Finally
+                    task.Dispose()
+                End Try
             End If
 
             If dicselection(StringResources.GlobalKey()) Then
                 command.CommandText = StringResources.CreateGlobalTableCommand()
                 command.ExecuteNonQuery()
                 Dim task As New ExportDetailWriter(Me, connString.ToString())
-                ExportGlobal(task)
-                task.Dispose()
+                Try
+                    ExportGlobal(task)
+                Finally
+                    task.Dispose()
+                End Try
             End If
 
             If dicselection(StringResources.WebApplicationsKey()) Then
                 Dim task As New SectionExporter(Me, connString.ToString())
-                ExportWebApplications(task, True, True)
-                task.Dispose()
+                Try
+                    ExportWebApplications(task, True, True)
+                Finally
+                    task.Dispose()
+                End Try
             End If
             If dicselection(StringResources.SiteCollectionsKey()) Then
                 Dim task As New ExportSheetWriter(Me, connString.ToString(), StringResources.SiteCollectionsTableName())
-                ExportSiteCollections(task)
-                task.Dispose()
+                Try
+                    ExportSiteCollections(task)
+                Finally
+                    task.Dispose()
+                End Try
             End If
             If dicselection(StringResources.SitesKey()) Then
                 Dim task As New PagedAccessWriter(Me, connString.ToString())
-                ExportSites(task, True, True, True, True)
-                task.Dispose()
+                Try
+                    ExportSites(task, True, True, True, True)
+                Finally
+                    task.Dispose()
+                End Try
             End If
             If dicselection(StringResources.ListsKey()) Then
                 Dim task As New ExportSectionWriter(Me, connString.ToString(), StringResources.ListsTableName())
-                ExportLists(task, True, True)
-                task.Dispose()
+                Try
+                    ExportLists(task, True, True)
+                Finally
+                    task.Dispose()
+                End Try
             End If
             If dicselection(StringResources.LogFileKey()) Then
                 ' The log file and the activity log are written beside the database, named by
                 ' swapping its extension.
-                Dim saveLogFile As String = filename.Replace(StringResources.DatabaseExtension(), StringResources.LogFileExtension())
+                Dim saveLogFile As String = filename
+                If saveLogFile.EndsWith(StringResources.DatabaseExtension(), StringComparison.OrdinalIgnoreCase) Then saveLogFile = saveLogFile.Substring(0, saveLogFile.Length - StringResources.DatabaseExtension().Length)
+                saveLogFile &= StringResources.LogFileExtension()
                 Me.ExtractResourceToFile(saveLogFile)
             End If
 
