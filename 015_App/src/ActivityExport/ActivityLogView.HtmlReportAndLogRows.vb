@@ -166,7 +166,9 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
     ''' settings summary into euMNK.
     ''' </summary>
     Private Sub LoadActivityLog()
-        Dim activityInfocDBConnection As OleDbConnection
+        Dim activityInfocDBConnection As OleDbConnection = Nothing
+        Dim cmdCount As OleDbCommand = Nothing
+        Dim dataReader As OleDbDataReader = Nothing
         Dim connectionString As StringBuilder
         Dim noSplitterColumnsCount As Long = 0
         Dim iCmd As OleDbCommand = Nothing
@@ -180,7 +182,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             activityInfocDBConnection.Open()
 
             Dim totalCount As Long = 0
-            Dim cmdCount = New OleDbCommand()
+            cmdCount = New OleDbCommand()
             cmdCount.Connection = activityInfocDBConnection
             cmdCount.CommandText = StringResources.cok()
             ' ExecuteScalar returns Nothing for an empty result, and Convert.ToInt64 turns that
@@ -191,7 +193,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             noSplitterColumnsCount = Convert.ToInt64(cmdCount.ExecuteScalar)
 
             iCmd = New OleDbCommand(StringResources.com(), activityInfocDBConnection)
-            Dim dataReader As OleDbDataReader = iCmd.ExecuteReader()
+            dataReader = iCmd.ExecuteReader()
 
             ' When the second count is zero, the reader is not consumed and a fixed page is shown
             ' instead of the summary.
@@ -204,8 +206,19 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         Catch ex As Exception
             Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.coo(), ex.Message)
         Finally
+            If Not dataReader Is Nothing Then
+                dataReader.Close()
+            End If
+            If Not cmdCount Is Nothing Then
+                cmdCount.Dispose()
+            End If
             If Not iCmd Is Nothing Then
+                iCmd.Dispose()
                 iCmd = Nothing
+            End If
+            If Not activityInfocDBConnection Is Nothing Then
+                activityInfocDBConnection.Close()
+                activityInfocDBConnection.Dispose()
             End If
         End Try
     End Sub
@@ -234,11 +247,13 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 ' the reader runs out.
                 While rowCount < totalCount AndAlso dataReader.Read
                     Try
-                        ' A DBNull type leaves typeOfCol at the previous row's value. Text that is
+                        ' A DBNull type sets typeOfCol to 0. Text that is
                         ' not an integer sets it to 0 through TryParse. Only negative types are
                         ' collected.
                         If Not dataReader(StringResources.coc()) Is DBNull.Value Then
                             Integer.TryParse(CStr(dataReader(StringResources.coc())), typeOfCol)
+                        Else
+                            typeOfCol = 0
                         End If
                         If typeOfCol < 0 Then
                             ' IIf evaluates both arms; cdb is preferred and ccy is the fallback.
@@ -818,6 +833,13 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                         End If
                         Me.dbConnection.Dispose()
                         Me.dbConnection = Nothing
+                    End If
+                    If Not (Me.olcon Is Nothing) Then
+                        If Me.olcon.State <> ConnectionState.Closed Then
+                            Me.olcon.Close()
+                        End If
+                        Me.olcon.Dispose()
+                        Me.olcon = Nothing
                     End If
                     If Not (Me.dataAdapter Is Nothing) Then
                         Me.dataAdapter.Dispose()
