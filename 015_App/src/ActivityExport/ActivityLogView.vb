@@ -50,7 +50,7 @@ Namespace ActivityExport
                     If mSummaryDocument IsNot Nothing Then
                         If String.Equals(mRootType, ActivityLogView.Type.Site.ToString()) Then
                             navigator = mSummaryDocument.CreateNavigator()
-                            size = CDbl(navigator.Evaluate(StringResources.SiteQueryStart() & mCurrentKey & StringResources.SiteSizeQueryEnd()))
+                            size = CDbl(navigator.Evaluate(StringResources.SiteQueryStart() & url.ToLower() & StringResources.SiteSizeQueryEnd()))
                             count = CDbl(navigator.Evaluate(StringResources.SiteCountQuery()))
                         Else
                             summaryNode = mSummaryDocument.SelectSingleNode(StringResources.NodeQueryStart() & url & StringResources.NodeQueryEnd())
