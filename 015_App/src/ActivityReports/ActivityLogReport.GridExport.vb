@@ -101,9 +101,10 @@ Partial Public Class ActivityLogReport
                                 ' 25 percent. The bar restarts for each page because rowIndex
                                 ' resets.
                                 processStatusUpdater1.UpdateProgress(writer.ProcessText, CInt(rowIndex / pageSize * 100))
-                                ' Exit While leaves only this row loop, and OnEndPage still runs
-                                ' in Finally.
+                                ' Clearing isReady ends the page loop after this page, Exit While
+                                ' leaves this row loop, and OnEndPage still runs in Finally.
                                 If processStatusUpdater1.IsCancelled() Then
+                                    isReady = False
                                     Exit While
                                 End If
 
@@ -137,6 +138,7 @@ Partial Public Class ActivityLogReport
                                 rowIndex += 1
                                 processStatusUpdater1.UpdateProgress(writer.ProcessText, CInt(rowIndex / pageSize * 100))
                                 If processStatusUpdater1.IsCancelled() Then
+                                    isReady = False
                                     Exit While
                                 End If
                             End While
