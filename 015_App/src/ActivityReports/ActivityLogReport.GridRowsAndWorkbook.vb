@@ -289,9 +289,9 @@ Partial Public Class ActivityLogReport
                 Directory.CreateDirectory(AppEnvironment.AppPaths.GetReportFolder())
             End If
             ' A resource name that is not found yields Nothing. The Read below then throws, which
-            ' is only logged.
+            ' is logged and passed on to the caller.
             Stream = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(ReportStrings.TemplateResourceName())
-            fs = New FileStream(file, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+            fs = New FileStream(file, FileMode.Create, FileAccess.ReadWrite)
 
             Dim bw As New BinaryWriter(fs)
             If (bw IsNot Nothing) Then
@@ -311,6 +311,7 @@ Partial Public Class ActivityLogReport
             End If
         Catch ex As Exception
             Logging.LogManager.Instance().WriteToLog(ReportStrings.TemplateLogSource(), ReportStrings.TemplateLogMethod(), ex.Message)
+            Throw
         Finally
             If fs IsNot Nothing Then
                 fs.Close() 'does flush as well
@@ -355,38 +356,59 @@ Partial Public Class ActivityLogReport
             ' throws KeyNotFoundException, which skips every later sheet and shows the error.
             If dict(ReportStrings.ReportBodySheetKey()) Then
                 Dim sheetWriter As New ExcelSheetWriter(Me, fileName)
-                WriteReportBody(sheetWriter)
-                sheetWriter.Dispose()
+                Try
+                    WriteReportBody(sheetWriter)
+                Finally
+                    sheetWriter.Dispose()
+                End Try
             End If
             If dict(ReportStrings.ListItemsWithViewsSheetKey()) Then
                 Dim headerWriter As New ExcelHeaderSheetWriter(Me, fileName)
-                ExportListItemsWithViews(headerWriter)
-                headerWriter.Dispose()
+                Try
+                    ExportListItemsWithViews(headerWriter)
+                Finally
+                    headerWriter.Dispose()
+                End Try
             End If
             If dict(ReportStrings.ListItemsSheetKey()) Then
                 Dim summaryWriter As New ExcelSummaryWriter(Me, fileName)
-                ExportListItems(summaryWriter)
-                summaryWriter.Dispose()
+                Try
+                    ExportListItems(summaryWriter)
+                Finally
+                    summaryWriter.Dispose()
+                End Try
             End If
             If dict(ReportStrings.DetailsSheetKey()) Then
                 Dim detailTask As New DetailExportTask(Me, fileName)
-                ExportItemDetails(detailTask, True, True)
-                detailTask.Dispose()
+                Try
+                    ExportItemDetails(detailTask, True, True)
+                Finally
+                    detailTask.Dispose()
+                End Try
             End If
             If dict(ReportStrings.CatalogSheetKey()) Then
                 Dim catalogTask As New CatalogExportTask(Me, fileName)
-                RunExport(catalogTask)
-                catalogTask.Dispose()
+                Try
+                    RunExport(catalogTask)
+                Finally
+                    catalogTask.Dispose()
+                End Try
             End If
             If dict(ReportStrings.ReportRowsSheetKey()) Then
                 Dim pagedWriter As New PagedReportWriter(Me, fileName)
-                FillReportRows(pagedWriter, True, True, True, True)
-                pagedWriter.Dispose()
+                Try
+                    FillReportRows(pagedWriter, True, True, True, True)
+                Finally
+                    pagedWriter.Dispose()
+                End Try
             End If
             If dict(ReportStrings.SummarySheetKey()) Then
                 Dim sheetWriter2 As New ExcelSheetWriter2(Me, fileName)
-                ExportSummarySheet(sheetWriter2, True, True)
-                sheetWriter2.Dispose()
+                Try
+                    ExportSummarySheet(sheetWriter2, True, True)
+                Finally
+                    sheetWriter2.Dispose()
+                End Try
             End If
             If dict(ReportStrings.OriginalFileKey()) Then
                 ' The copy's name comes from replacing the Excel extension with the suffix.
