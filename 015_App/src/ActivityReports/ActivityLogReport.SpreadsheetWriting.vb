@@ -70,18 +70,18 @@ Namespace ActivityReports
             New Font(
                 New Italic(),
                 New Underline(),
-                New Strike()),
-            New FontSize() With {
-                       .Val = 11.0
-                   },
-            New FontName() With {
-                       .Val = App.Export.Forms.ReportStrings.DefaultFontName()
-                   },
-            New DocumentFormat.OpenXml.Spreadsheet.Color() With {
-                       .Rgb = New HexBinaryValue() With {
-                           .Value = App.Export.Forms.ReportStrings.FontColorRgb()
-                       }
-                   }
+                New Strike(),
+                New FontSize() With {
+                           .Val = 11.0
+                       },
+                New DocumentFormat.OpenXml.Spreadsheet.Color() With {
+                           .Rgb = New HexBinaryValue() With {
+                               .Value = App.Export.Forms.ReportStrings.FontColorRgb()
+                           }
+                       },
+                New FontName() With {
+                           .Val = App.Export.Forms.ReportStrings.DefaultFontName()
+                       })
        ),
        New Fills(
             New Fill(
