@@ -150,6 +150,7 @@ Partial Public Class ActivityLogReport
         Dim clickedColumn As DataGridViewColumn
 
         grid = DirectCast(sender, DataGridView)
+        If e.ColumnIndex < 0 Then Return
         clickedColumn = grid.Columns(e.ColumnIndex)
 
         If TypeOf clickedColumn Is DataGridViewLinkColumn Then
@@ -164,6 +165,7 @@ Partial Public Class ActivityLogReport
         Dim clickedColumn As DataGridViewColumn
 
         treeGrid = DirectCast(sender, ContentTree)
+        If e.ColumnIndex < 0 Then Return
         clickedColumn = treeGrid.Columns(e.ColumnIndex)
 
         If TypeOf clickedColumn Is DataGridViewLinkColumn Then
@@ -409,12 +411,17 @@ Partial Public Class ActivityLogReport
         Dim intCount As Integer = 0
 
         For Each item As KeyValuePair(Of String, String) In lstData
-            strbuilder.AppendLine(ReportStrings.TABLE_ROWITEM + intCount.ToString() + ReportStrings.VALUE_ACTUAL + item.Key + ReportStrings.SAMPLEV_ACTUAL + item.Value + ReportStrings.TR_BR)
+            strbuilder.AppendLine(ReportStrings.TABLE_ROWITEM + intCount.ToString() + ReportStrings.VALUE_ACTUAL + HtmlText(item.Key) + ReportStrings.SAMPLEV_ACTUAL + HtmlText(item.Value) + ReportStrings.TR_BR)
             intCount += 1
         Next
 
 
     End Sub
+
+    Private Shared Function HtmlText(ByVal value As String) As String
+        If value Is Nothing Then Return String.Empty
+        Return value.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;").Replace("'", "&#39;")
+    End Function
 
     Private Sub WriteSectionStart()
         strbuilder.AppendLine(ReportStrings.STXTHEADER_STYLE)
@@ -429,10 +436,10 @@ Partial Public Class ActivityLogReport
     End Sub
 
     Private Sub BuildReportFromDatabase()
-        Dim conn As OleDbConnection
+        Dim conn As OleDbConnection = Nothing
         Dim connBuilder As StringBuilder
         Dim activityCount As Long = 0
-        Dim dr As OleDbDataReader
+        Dim dr As OleDbDataReader = Nothing
         Dim oCommand As OleDbCommand = Nothing
 
         Try
@@ -453,6 +460,7 @@ Partial Public Class ActivityLogReport
 
             oCmd.CommandText = ReportStrings.SELECT_COUNT_MAPPING
             activityCount = Convert.ToInt64(oCmd.ExecuteScalar())
+            oCmd.Dispose()
             oCommand = New OleDbCommand(ReportStrings.SELECT_LOG_MAPPING_DETAILS_CONTENTCONSISTENCY, conn)
             dr = oCommand.ExecuteReader()
 
@@ -466,8 +474,15 @@ Partial Public Class ActivityLogReport
         Catch ex As Exception
             LogManager.Instance().WriteToLog(ReportStrings.ERROR_S, ReportStrings.ERROR_ACTIVITY_DETAILS, ex.Message)
         Finally
+            If dr IsNot Nothing Then
+                dr.Close()
+            End If
             If oCommand IsNot Nothing Then
+                oCommand.Dispose()
                 oCommand = Nothing
+            End If
+            If conn IsNot Nothing Then
+                conn.Close()
             End If
         End Try
     End Sub
@@ -704,7 +719,9 @@ Partial Public Class ActivityLogReport
             mspWriter.WriteEndElement()
             mspWriter.WriteEndElement()
             mspWriter.Close()
+            mspWriter = Nothing
             mSpreadSheet.Close()
+            mSpreadSheet = Nothing
         End Sub
 
         Public Sub OnEndPage() Implements ReportWriter.OnEndPage
@@ -730,6 +747,16 @@ Partial Public Class ActivityLogReport
         End Property
 
         Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+            If Not disposedValue AndAlso disposing Then
+                If mspWriter IsNot Nothing Then
+                    mspWriter.Close()
+                    mspWriter = Nothing
+                End If
+                If mSpreadSheet IsNot Nothing Then
+                    mSpreadSheet.Close()
+                    mSpreadSheet = Nothing
+                End If
+            End If
             disposedValue = True
         End Sub
 
