@@ -239,9 +239,8 @@ Namespace ActivityReports
                     End If
 
                     ' This reads listviewExporting_Row, which is set only when the exporting table
-                    ' has exactly one row. Otherwise the outer Catch logs the error and the report
-                    ' ends here.
-                    If TaskType = ReportStrings.Љ() Then
+                    ' has exactly one row. Otherwise the list title row is skipped.
+                    If TaskType = ReportStrings.Љ() AndAlso listviewExporting_Row IsNot Nothing Then
 
                         Dim listTitle As String = CStr(IIf(listviewExporting_Row(ReportStrings.dam()) Is DBNull.Value, "", listviewExporting_Row(ReportStrings.dam())))
 
@@ -326,17 +325,14 @@ Namespace ActivityReports
 
                                         Dim hasViewColumns As Boolean = False
                                         For Each viewInfo As ListViewInformation In listviewViews
-                                            ' This is overwritten on each pass, so the column
-                                            ' header below depends only on the last view in the
-                                            ' list.
-                                            hasViewColumns = viewInfo.AvailableColumns.Count > 0
+                                            ' This stays True once any view has columns, so the
+                                            ' column header below is written when any view in the
+                                            ' list has columns.
+                                            hasViewColumns = hasViewColumns OrElse viewInfo.AvailableColumns.Count > 0
                                             If viewInfo.MetadataPath <> String.Empty Then
-                                                ' isLongPath is never reset inside the loop. Once
-                                                ' the list path or any view path exceeds 247
-                                                ' characters, every later view row is flagged too.
-                                                If viewInfo.MetadataPath.Length > 247 Then
-                                                    isLongPath = True
-                                                End If
+                                                ' isLongPath is set again for each view, so only a
+                                                ' view path over 247 characters flags its own row.
+                                                isLongPath = viewInfo.MetadataPath.Length > 247
                                                 printer.AddRow(New Object() {ReportStrings.dax(), viewInfo.MetadataPath}, False, True, False, 1, isLongPath)
                                             End If
                                         Next
