@@ -125,6 +125,7 @@ Namespace ActivityReports
             sqlString = ReportStrings.SelectEventsAfter()
             TotalEvents = ReportStrings.EventsTitle()
 
+            Try
             xmlDocument = New System.Xml.XmlDocument()
             xmlDocument.Load(ActivityLogPath & ReportStrings.ActivityXmlFile())
 
@@ -144,7 +145,6 @@ Namespace ActivityReports
 
             Dim cntr As Long = 0
             Dim rowcount1 As Long = TotalEventCount
-            Try
                 ' TotalRowCount is set before OnPrepareTreeView, so the writer knows the total
                 ' size before the tree is prepared.
                 handler.TotalRowCount = TotalEventCount
@@ -163,9 +163,9 @@ Namespace ActivityReports
 
                     If TypeOf handler Is PagedReportWriter Then
 
-                        ' This loop runs while the writer reports rows left and no page has
-                        ' failed.
-                        While handler.TotalRowCount > 0 And con
+                        ' This loop runs while the writer reports rows left, no page has
+                        ' failed and the export has not been cancelled.
+                        While handler.TotalRowCount > 0 And con And Not processStatusUpdater1.IsCancelled()
                             Try
                                 handler.OnBeginPage()
 
@@ -229,9 +229,10 @@ Namespace ActivityReports
 
                             If dr(ReportStrings.SizeColumn()) IsNot DBNull.Value Then Double.TryParse(CStr(dr(ReportStrings.SizeColumn())), F1)
                             If dr(ReportStrings.VersionColumn()) IsNot DBNull.Value Then Double.TryParse(CStr(dr(ReportStrings.VersionColumn())), F2)
-                            ' userNtLogin and parentPermLevel are declared outside the row loop
-                            ' and are not reset per row, so a DBNull or unparsable value keeps the
-                            ' previous row's number, unlike F1 and F2.
+                            ' parentPermLevel is declared outside the row loop and is not reset
+                            ' per row, so a DBNull value keeps the previous row's number, unlike
+                            ' F1, F2 and userNtLogin.
+                            userNtLogin = 0
                             If dr(ReportStrings.UserIdColumn()) IsNot DBNull.Value Then Integer.TryParse(CStr(dr(ReportStrings.UserIdColumn())), userNtLogin)
                             If dr(ReportStrings.PermissionLevelColumn()) IsNot DBNull.Value Then Integer.TryParse(CStr(dr(ReportStrings.PermissionLevelColumn())), parentPermLevel)
 
