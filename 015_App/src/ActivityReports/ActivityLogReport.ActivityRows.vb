@@ -174,8 +174,9 @@ Partial Public Class ActivityLogReport
     End Try
 
 
-    ' Loaded outside any Try, so a failure here propagates to the caller. The field is cleared in
+    ' A failure here is logged by the last Catch. The field is cleared in
     ' the last Finally and is valid only during this call.
+    Try
     xmlDocument = New Xml.XmlDocument
     xmlDocument.Load(ActivityLogPath + ReportStrings.ActionsXmlFile())
 
@@ -193,7 +194,6 @@ Partial Public Class ActivityLogReport
     ' each page.
     rowCount1 = totalLst
 
-    Try
       ' The writer's total comes from totSucc, not from totalLst.
       c.TotalRowCount = totSucc
       c.OnPrepareTreeView()
@@ -337,7 +337,7 @@ Partial Public Class ActivityLogReport
               totbytes = totrecProcessed.ToString()
             End If
             If ExportOptions.FileOptions.ExportPhysicalFile Then
-              itemurlname = CStr(ActivityDt.Item(ReportStrings.ColumnItemUrl()))
+              itemurlname = CStr(IIf(ActivityDt.Item(ReportStrings.ColumnItemUrl()) Is DBNull.Value, "", ActivityDt.Item(ReportStrings.ColumnItemUrl())))
               istotalExceedsThreshold = False
               If itemurlname.Length > 247 Then
                 istotalExceedsThreshold = True
