@@ -172,20 +172,20 @@ Namespace ActivityReports
                 End If
 
             End Try
-            xmlDocument = New System.Xml.XmlDocument()
-            xmlDocument.Load(ActivityLogPath & ReportStrings.cwh)
-            If Dlrqs.Checked = True Then
-                euMNK.Visible = True
-                BuildReportFromDatabase()
-            End If
-            If ExportOptions.FileOptions.ExportPhysicalFile = False And dr1 IsNot Nothing Then
-                dr1.Read()
-            End If
-
-            itemCountLog = 0
-            RowTotal = qrTotalRecords
-
             Try
+                xmlDocument = New System.Xml.XmlDocument()
+                xmlDocument.Load(ActivityLogPath & ReportStrings.cwh)
+                If Dlrqs.Checked = True Then
+                    euMNK.Visible = True
+                    BuildReportFromDatabase()
+                End If
+                If ExportOptions.FileOptions.ExportPhysicalFile = False And dr1 IsNot Nothing Then
+                    dr1.Read()
+                End If
+
+                itemCountLog = 0
+                RowTotal = qrTotalRecords
+
                 ' The writer's row count comes from OpenReader's count, while RowTotal comes from
                 ' qrTotalRecords; paged mode loops on the first, tree mode on the second.
                 writer.TotalRowCount = totalROwCount
@@ -246,8 +246,8 @@ Namespace ActivityReports
                                     ProgressHelper.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
 
                                     ' Stops the current page as soon as this returns True; the
-                                    ' outer loop then goes on to the next page.
-                                    If (ProgressHelper.__n63503696df3665f66c9c53e2()) Then Exit While
+                                    ' outer loop then ends after this page.
+                                    If (ProgressHelper.__n63503696df3665f66c9c53e2()) Then isReaderOpen = False : Exit While
                                 End While
 
                             Catch ex As Exception
@@ -265,6 +265,7 @@ Namespace ActivityReports
 
                             totalMilliseconds = 0
                             n = 0
+                            aclcnt = 0
                             strTime = String.Empty
                             strDate = String.Empty
                             excpstring1 = String.Empty
@@ -276,7 +277,7 @@ Namespace ActivityReports
                             If dr(ReportStrings.cyj) IsNot DBNull.Value Then
                                 Double.TryParse(CStr(dr(ReportStrings.cyj)), n)
                             End If
-                            ' aclcnt and aclcnt1 are not reset per row, so a DBNull column keeps
+                            ' aclcnt1 is not reset per row, so a DBNull column keeps
                             ' the previous row's value, while an unparsable one yields 0.
                             If dr(ReportStrings.csa) IsNot DBNull.Value Then
                                 Integer.TryParse(CStr(dr(ReportStrings.csa)), aclcnt)
