@@ -60,7 +60,7 @@ Partial Public Class ActivityLogReport
                 If (Not xmlDocument Is Nothing) Then
                     If (String.Equals(currentSite, ActivityLogReport.Type.Site.ToString())) Then
                         Dim navigator As System.Xml.XPath.XPathNavigator = xmlDocument.CreateNavigator()
-                        x = navigator.Evaluate(String.Concat(ReportStrings.czo(), currentPath, ReportStrings.czp()))
+                        x = navigator.Evaluate(String.Concat(ReportStrings.czo(), url.ToLower(), ReportStrings.czp()))
                         y = navigator.Evaluate(ReportStrings.czi())
                     Else
                         Dim node As System.Xml.XmlNode = xmlDocument.SelectSingleNode(ReportStrings.czj() + url + ReportStrings.czk())
