@@ -220,12 +220,16 @@ Namespace ActivityReports
                                     ' divisor is never 0 here because the loop only runs while
                                     ' RowCount < TotalCntDet.
                                     processStatusUpdater1.SetProcessState(exporter.ProcessText, CInt(RowCount / TotalCntDet * 100))
-                                    ' Cancelling leaves only the current page. OnEndPage still
-                                    ' runs in the Finally.
+                                    ' Cancelling ends the export after the current page. OnEndPage
+                                    ' still runs in the Finally.
                                     If processStatusUpdater1.CheckCancel() Then
+                                        HasInputData = False
                                         Exit While
                                     End If
                                 End While
+                                If RowCount < TotalCntDet Then
+                                    HasInputData = False
+                                End If
                             Catch ex As Exception
                                 HasInputData = False
 
@@ -276,14 +280,14 @@ Namespace ActivityReports
                             ' ImportRow gets the untrimmed column value, not ParentFoldername. The
                             ' Parntcnt column must be non-null here, since CInt on DBNull throws
                             ' and the outer Catch then ends the whole loop.
-                            ImportRow(oleDbDataReaderOutput, CStr(oleDbDataReaderInput(ReportStrings.lg_varwmviversion)), ListItemCountText, ListItemSizeText, ListItemCount, ListItemSize, treeDoubleUpsize, outputRecordsCount, SiteName, "", CInt(oleDbDataReaderInput(ReportStrings.LogOptions_ObjColumnParntcnt)))
+                            ImportRow(oleDbDataReaderOutput, Convert.ToString(oleDbDataReaderInput(ReportStrings.lg_varwmviversion)), ListItemCountText, ListItemSizeText, ListItemCount, ListItemSize, treeDoubleUpsize, outputRecordsCount, SiteName, "", CInt(oleDbDataReaderInput(ReportStrings.LogOptions_ObjColumnParntcnt)))
                             ' A zero count or size is shown as an empty cell rather than "0".
                             If treeDoubleCount <> CDbl(0) Then cntstr = treeDoubleCount.ToString()
                             If treeDoubleUpsize <> CDbl(0) Then upsizestr = treeDoubleUpsize.ToString()
 
                             If ExportOptions.FileOptions.ExportPhysicalFile Then
 
-                                Dim PhysicalFileNameURL As String = CStr(oleDbDataReaderInput(ReportStrings.lg_varAttachmentname))
+                                Dim PhysicalFileNameURL As String = Convert.ToString(oleDbDataReaderInput(ReportStrings.lg_varAttachmentname))
                                 Dim longFile = False
                                 ' Paths longer than 247 characters are marked through the longFile
                                 ' flag passed to AddTreeGridRow.
