@@ -129,6 +129,7 @@ Partial Public Class ActivityLogReport
             End If
         End Try
         ' The settings file is loaded whether or not the queries above succeeded.
+        Try
         xmlDocument = New XmlDocument()
         xmlDocument.Load(ActivityLogPath & ReportStrings.SettingsFileName())
         If ChkDatabaseReport.Checked = True Then
@@ -145,7 +146,6 @@ Partial Public Class ActivityLogReport
         ' The activity count caps the tree-mode rows. When it is 0, the "no records" branch is
         ' taken even if the select would return rows.
         intRowCountIdentify = lngCountIdentify
-        Try
             ' TotalRowCount must be set before OnPrepareTreeView, which prepares the view for that
             ' number of rows.
             TGR.TotalRowCount = lngCountIdentify
@@ -160,9 +160,9 @@ Partial Public Class ActivityLogReport
 
                 If TypeOf TGR Is PagedReportWriter Then
                     ' This loop never changes TotalRowCount itself. It ends when TotalRowCount
-                    ' reaches zero or a page fails and clears DataIdentified. Cancellation only
-                    ' leaves the inner row loop.
-                    Do While TGR.TotalRowCount > 0 And DataIdentified = True
+                    ' reaches zero, a page fails and clears DataIdentified, or the user cancels.
+                    ' Cancellation leaves the inner row loop and stops this loop before the next page.
+                    Do While TGR.TotalRowCount > 0 And DataIdentified = True And Not ProgressHelper.IsCancelled()
                         Try
                             TGR.OnBeginPage()
                             intRowCount = 0
