@@ -210,7 +210,7 @@ Namespace ActivityReports
             MyBase.Initialize(pageViewName)
             ' Settings are reloaded on every call, so the column layout follows the current
             ' settings rather than those read in the constructor. Every case except the report
-            ' page reads FileOptions, so the load has to return a value for those cases.
+            ' page reads FileOptions, and a load that returns Nothing is treated as no physical export.
             taskSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & ReportStrings.cur())
             Select Case pageViewName
                 Case ReportStrings.crx()
@@ -229,6 +229,7 @@ Namespace ActivityReports
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
                     AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
+                    AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
                 Case ReportStrings.crv()
                     Dim grid As DataGridView = CType(settingsPage.ContentView, System.Windows.Forms.DataGridView)
@@ -257,7 +258,7 @@ Namespace ActivityReports
                     grid.Columns.Clear()
                     ' Without physical export the catalog grid has neither the cwm nor the cwn
                     ' column, so no visibility switch is needed.
-                    If taskSettings.FileOptions.ExportPhysicalFile = True Then
+                    If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
                         avr(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
                         avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
                         avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
@@ -301,7 +302,7 @@ Namespace ActivityReports
                     ' With physical export the first column keeps the name cwo but shows des as
                     ' its header, and a link column cwn is added. Without it the header is just
                     ' cwo.
-                    If taskSettings.FileOptions.ExportPhysicalFile = True Then
+                    If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
                         Dim nameColumn As New ExportControls.__nf1ebf0eb3d154d7457e488a6()
                         nameColumn.Name = ReportStrings.cwo()
                         nameColumn.HeaderText = ReportStrings.des()
@@ -358,7 +359,7 @@ Namespace ActivityReports
                     AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
-                    If taskSettings.FileOptions.ExportPhysicalFile = True Then
+                    If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
                         avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
                         avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
                         avs(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
@@ -427,7 +428,7 @@ Namespace ActivityReports
 
                     ' The Λ column exists only when physical files were exported, so column
                     ' positions after it shift by one between the two layouts.
-                    If taskSettings.FileOptions.ExportPhysicalFile = True Then
+                    If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
                         avr(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
                     End If
 
@@ -460,7 +461,7 @@ Namespace ActivityReports
             AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
             grid.Rows.Clear()
             grid.Columns.Clear()
-            If taskSettings.FileOptions.ExportPhysicalFile = True Then
+            If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
                 avs(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
                 avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
                 avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
