@@ -43,7 +43,7 @@ Namespace ActivityReports
                     objTaskSetting.ScheduleSettings.HasPasswordChanged = True
                     ' StartTime is parsed with the current culture and written back in
                     ' StartTimeFormat. A value that does not parse throws, which skips Save and
-                    ' the file copy, and the failure is only logged.
+                    ' the file copy, and the failure is logged and False is returned.
                     objTaskSetting.ScheduleSettings.StartTime = Convert.ToDateTime(objTaskSetting.ScheduleSettings.StartTime).ToString(ReportStrings.StartTimeFormat)
                     objTaskSetting.Save()
                     If Directory.Exists(taskPath) Then
@@ -68,6 +68,7 @@ Namespace ActivityReports
                 End If
             Catch ex As Exception
                 LogManager.Instance().WriteToLog(ReportStrings.CopyTaskLogSource, ReportStrings.CopyTaskLogMessage, sourceTaskName, destinationTaskName, userName, ex.Message)
+                Return False
             Finally
                 If dt IsNot Nothing Then
                     dt.Dispose()
@@ -79,7 +80,7 @@ Namespace ActivityReports
                     taskSrvMgr = Nothing
                 End If
             End Try
-            ' Returns True on every path, including after a logged failure.
+            ' Returns True unless a failure was logged above.
             Return True
         End Function
     End Class
