@@ -505,6 +505,7 @@ Namespace AdvancedSearchRuleWizard
             If chooser.ShowDialog() = DialogResult.OK Then
                 Me.LoadProperties(Me.currentTaskSettings)
             End If
+            chooser.Dispose()
         End Sub
 
         Private Sub RemoveRuleButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveRuleButton.Click
@@ -524,6 +525,7 @@ Namespace AdvancedSearchRuleWizard
             If Me.Validate() Then
                 Dim searchDialog As New SearchResultsUI.SearchResultForm(Me.currentTaskSettings)
                 searchDialog.ShowDialog()
+                searchDialog.Dispose()
             End If
         End Sub
 
@@ -647,6 +649,7 @@ Namespace AdvancedSearchRuleWizard
         Private Sub OptionsButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptionsButton.Click
             Dim optionsForm As New ActivityExport.SearchOptionsForm(Me.currentTaskSettings)
             optionsForm.ShowDialog()
+            optionsForm.Dispose()
         End Sub
 
         Private Sub FilterOption_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AndFilterOption.CheckedChanged, ORFilterOption.CheckedChanged
@@ -661,14 +664,14 @@ Namespace AdvancedSearchRuleWizard
             For index As Integer = 1 To Me.RulesList.Items.Count - 1
                 Dim ruleListItem As RuleItem = DirectCast(Me.RulesList.Items(index), RuleItem)
                 Dim trimmedRule As String = ruleListItem.InternalRule.TrimStart()
-                ' The prefix test ignores case and leading spaces, but the replacement works on
-                ' the untrimmed text.
+                ' The prefix test ignores case and leading spaces, and only that leading prefix
+                ' is replaced.
                 If trimmedRule.StartsWith(StringResources.ªЪ(), StringComparison.InvariantCultureIgnoreCase) Then
-                    ruleListItem.InternalRule = ruleListItem.InternalRule.Replace(StringResources.ªЪ(), logicalOperator)
-                    ruleListItem.DisplayRule = ruleListItem.DisplayRule.Replace(StringResources.ªЪ(), logicalOperator)
+                    ruleListItem.InternalRule = ReplaceLeadingWord(ruleListItem.InternalRule, StringResources.ªЪ(), logicalOperator)
+                    ruleListItem.DisplayRule = ReplaceLeadingWord(ruleListItem.DisplayRule, StringResources.ªЪ(), logicalOperator)
                 ElseIf trimmedRule.StartsWith(StringResources.ªЫ(), StringComparison.InvariantCultureIgnoreCase) Then
-                    ruleListItem.InternalRule = ruleListItem.InternalRule.Replace(StringResources.ªЫ(), logicalOperator)
-                    ruleListItem.DisplayRule = ruleListItem.DisplayRule.Replace(StringResources.ªЫ(), logicalOperator)
+                    ruleListItem.InternalRule = ReplaceLeadingWord(ruleListItem.InternalRule, StringResources.ªЫ(), logicalOperator)
+                    ruleListItem.DisplayRule = ReplaceLeadingWord(ruleListItem.DisplayRule, StringResources.ªЫ(), logicalOperator)
                 End If
                 ' A ListBox does not repaint when a field of an item object changes. Removing and
                 ' reinserting the item makes it show the new DisplayRule.
@@ -676,6 +679,14 @@ Namespace AdvancedSearchRuleWizard
                 Me.RulesList.Items.Insert(index, ruleListItem)
             Next
         End Sub
+
+        Private Shared Function ReplaceLeadingWord(ByVal text As String, ByVal oldWord As String, ByVal newWord As String) As String
+            Dim start As Integer = text.Length - text.TrimStart().Length
+            If text.Substring(start).StartsWith(oldWord, StringComparison.InvariantCultureIgnoreCase) Then
+                Return text.Substring(0, start) & newWord & text.Substring(start + oldWord.Length)
+            End If
+            Return text
+        End Function
 
 #End Region
 
