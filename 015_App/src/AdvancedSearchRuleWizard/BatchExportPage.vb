@@ -757,12 +757,12 @@ Friend Class BatchExportPage
                 strSourceFilePath = "Pelvera.SPListX.UIManagement.SampleExport.xlsx"
                 m_SearchResource = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(strSourceFilePath)
                 strBatchFilePath = AppPaths.GetAppTempDirectory() & "ExportMetadata.xlsx"
-                fs = New FileStream(strBatchFilePath, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                fs = New FileStream(strBatchFilePath, FileMode.Create, FileAccess.ReadWrite)
             ElseIf showCase = BatchExportPage2.BatchFileShowCase.CSV Then
                 strSourceFilePath = "Pelvera.SPListX.UIManagement.SampleExport.csv"
                 m_SearchResource = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(strSourceFilePath)
                 strBatchFilePath = AppPaths.GetAppTempDirectory() & "ExportMetadata.csv"
-                fs = New FileStream(strBatchFilePath, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                fs = New FileStream(strBatchFilePath, FileMode.Create, FileAccess.ReadWrite)
             End If
             w = New BinaryWriter(fs)
             If Not w Is Nothing Then
@@ -915,8 +915,11 @@ Friend Class BatchExportPage
     ''' whichever control is visible.
     ''' </summary>
     Private Sub ComboBox_TextChanged(sender As Object, e As EventArgs) Handles URLComboBox.TextChanged, URLComboBox.SelectedIndexChanged, PathComboBox.TextChanged, PathComboBox.SelectedIndexChanged
-        URLTextBox.Text = URLComboBox.Text
-        DestinationPathTextBox.Text = PathComboBox.Text
+        If sender Is URLComboBox Then
+            URLTextBox.Text = URLComboBox.Text
+        Else
+            DestinationPathTextBox.Text = PathComboBox.Text
+        End If
     End Sub
 
     Private Sub SheetNameCombo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles SheetNameCombo.SelectedIndexChanged
