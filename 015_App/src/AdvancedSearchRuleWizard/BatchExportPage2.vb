@@ -223,7 +223,7 @@ Partial Public Class BatchExportPage2
 
             cmdClear.Enabled = True
             StatusLabel.Text = ""
-            If (GetText(txtFileName) = String.Empty) Then GetExtractedMetadata()
+            If (GetText(txtFileName) <> String.Empty) Then GetExtractedMetadata()
 
         Catch ex As Exception
             LogProvider.Instance.WriteToLog(Constants.Module.ModuleBatch, Constants.Common.ActionSelectBatchFile, ex.Message)
