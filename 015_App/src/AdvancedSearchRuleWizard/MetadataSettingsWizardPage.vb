@@ -133,15 +133,12 @@ Partial Public Class MetadataSettingsWizardPage
             ElseIf Me.metadataSettings.TagTimeStampMetadataFile Then
                 TagTimestampMetadataRadioButton.Checked = True
             End If
+            CreateLMFCCheckBox.Checked = Me.metadataSettings.LateMetadateFileCreation
 
             ' Load AlternateHeaders
 
-            If (Not String.IsNullOrEmpty(Me.currentTaskSettings.SelectedColumns) Or Me.currentTaskSettings.AlternateHeaders.Count > 0) Then
-                ' This clears the designer's two blank placeholder rows only when there is
-                ' something to load; otherwise those rows remain. Both operands of Or are always
-                ' evaluated.
-                ColumnMappingListView.Items.Clear()
-            End If
+            ' This clears the designer's two blank placeholder rows before loading.
+            ColumnMappingListView.Items.Clear()
 
             For Each selCol As AlternateHeader In Me.currentTaskSettings.AlternateHeaders
                 Dim newListItem As New ListViewItem(selCol.ColumnName)
