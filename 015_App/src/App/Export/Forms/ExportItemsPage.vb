@@ -97,7 +97,7 @@ Namespace App.Export.Forms
             Try
                 Dim column As DataGridViewColumn = ItemsDataGridView.Columns.Item(e.ColumnIndex)
                 ' Only the button column opens the traversal dialog.
-                If TypeOf column Is DataGridViewButtonColumn Then
+                If e.RowIndex >= 0 AndAlso TypeOf column Is DataGridViewButtonColumn Then
                     TraverseFolder()
                 End If
 
@@ -401,6 +401,7 @@ Namespace App.Export.Forms
                     ' longer shows Modified for these rows.
                     currentTaskSettings.SourceFieldsDataSet.ContentTable.AcceptChanges()
                 End If
+                folderTraversalForm.Dispose()
             Catch ex As Exception
                 Logging.LogManager.Instance.WriteToLog(ReportStrings.fwa(), ReportStrings.fwe(), ex.Message)
             End Try
