@@ -13,8 +13,8 @@ Partial Public Class ExportOptionsPage4
     Private exportViewOptions As ViewOptions
     Private skipMetadataFile As Boolean
     ''' <summary>
-    ''' Captured once in the constructor so Save can tell whether the export type changed on this
-    ''' page.
+    ''' Captured in the constructor and updated by Save after the mask is cleared, so Save can
+    ''' tell whether the export type changed since then.
     ''' </summary>
     Private originalMetadataType As MetadataOptions.ExportMetadataType
 
@@ -35,8 +35,10 @@ Partial Public Class ExportOptionsPage4
 
         ' The system icon is built at 16x16 to match the picture box size, then converted to a
         ' bitmap for PictureBox.Image.
-        AllColumnsPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap
-        UserDefinedColumnsPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap
+        Using infoIcon As New System.Drawing.Icon(SystemIcons.Information, 16, 16)
+            AllColumnsPictureBox.Image = infoIcon.ToBitmap
+            UserDefinedColumnsPictureBox.Image = infoIcon.ToBitmap
+        End Using
     End Sub
 
 
@@ -234,9 +236,10 @@ Partial Public Class ExportOptionsPage4
                 End If
             End If
             ' The file name mask is cleared only when the export type differs from the one
-            ' captured at construction.
+            ' last recorded for this page.
             If originalMetadataType <> Me.exportTaskSettings.Metadata.MetadataType Then
                 exportTaskSettings.Metadata.MetadataFileNameMask = String.Empty
+                originalMetadataType = Me.exportTaskSettings.Metadata.MetadataType
             End If
         Catch ex As Exception
             Logging.LogManager.Instance().WriteToLog("MetadataOptionsView", "Save", ex.Message)
