@@ -428,10 +428,11 @@ Friend Class ExportRulesPage
 
 
     Private Sub AddFieldsButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddFieldsButton.Click
-        Dim eFieldPicker As New ActivityReports.ColumnPickerDialog(taskSettings, False)
-        If (eFieldPicker.ShowDialog() = DialogResult.OK) Then
-            AddFields(taskSettings)
-        End If
+        Using eFieldPicker As New ActivityReports.ColumnPickerDialog(taskSettings, False)
+            If (eFieldPicker.ShowDialog() = DialogResult.OK) Then
+                AddFields(taskSettings)
+            End If
+        End Using
 
     End Sub
     ''' <summary>
@@ -546,8 +547,9 @@ Friend Class ExportRulesPage
             Next
         Catch ex As Exception
             Logging.LogManager.Instance().WriteToLog(ReportStrings.erp(), ReportStrings.esn(), ex.Message)
+            Return False
         Finally
-            ' Runs after an exception too, comparing whatever partial counts were reached.
+            ' Runs after an exception too, but then the result is not used and False is returned.
             result = (i = j)
         End Try
         Return result
@@ -846,6 +848,8 @@ Friend Class ExportRulesPage
                     Fieldvalue = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToQualifiedName(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.dtm(), Formatting.ValueFormatter.Quote(118))
                 ElseIf sValue = ReportStrings.ejd() Then
                     Fieldvalue = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToQualifiedName(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.dtm(), Formatting.ValueFormatter.Quote(115))
+                Else
+                    Return
                 End If
 
                 valuerule = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToString(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.dtm(), Formatting.ValueFormatter.Quote(sValue))
@@ -862,6 +866,8 @@ Friend Class ExportRulesPage
                     Fieldvalue = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToQualifiedName(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.dtm(), Formatting.ValueFormatter.Quote(1))
                 ElseIf sValue = ReportStrings.eit() Then
                     Fieldvalue = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToQualifiedName(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.dtm(), Formatting.ValueFormatter.Quote(4))
+                Else
+                    Return
                 End If
 
                 valuerule = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToString(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.dtm(), Formatting.ValueFormatter.Quote(sValue))
@@ -971,6 +977,11 @@ Friend Class ExportRulesPage
                             valuerule = valuerule.Substring(1)
                             Fieldvalue = Fieldvalue.Substring(1)
                         End If
+                    ElseIf Fieldvalue.Length < 5 Then
+                        If Fieldvalue.IndexOf(ReportStrings.err()) <> -1 Then
+                            valuerule = String.Concat(valuerule.Substring(0, 4), valuerule.Substring(5))
+                            Fieldvalue = Fieldvalue.Remove(Fieldvalue.IndexOf(ReportStrings.err()), 1)
+                        End If
                     ElseIf Fieldvalue.IndexOf(ReportStrings.err(), 4, 1) <> -1 Then
                         valuerule = String.Concat(valuerule.Substring(0, 4), valuerule.Substring(5))
                         Fieldvalue = String.Concat(Fieldvalue.Substring(0, 4), Fieldvalue.Substring(5))
@@ -1010,6 +1021,9 @@ Friend Class ExportRulesPage
                 ElseIf objRuleItem1.InternalText.StartsWith(ReportStrings.ern()) = True Then
                     objRuleItem1.InternalText = objRuleItem1.InternalText.Substring(4)
                     objRuleItem1.DisplayText = objRuleItem1.DisplayText.Substring(4)
+                ElseIf objRuleItem1.SubRules IsNot Nothing AndAlso (objRuleItem1.DisplayText.StartsWith(ReportStrings.erm()) OrElse objRuleItem1.DisplayText.StartsWith(ReportStrings.ern())) Then
+                    objRuleItem1.DisplayText = objRuleItem1.DisplayText.Substring(4)
+                    objRuleItem1.SubRules.Relation = ""
                 End If
 
                 RulesList.Items.Item(0) = objRuleItem1
