@@ -30,7 +30,9 @@ Friend Class FileOptionsPage : Inherits WizardPageBase : Implements IViewEx
         InitializeComponent()
         Me.m_TaskSettings = taskSettings
         Me.storeFileSystemOptions = Me.m_TaskSettings.FileOptions
-        Me.AlternateFileMaskPictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap
+        Using infoIcon As New Icon(SystemIcons.Information, 16, 16)
+            Me.AlternateFileMaskPictureBox.Image = infoIcon.ToBitmap
+        End Using
     End Sub
 
 #End Region
@@ -144,9 +146,8 @@ Friend Class FileOptionsPage : Inherits WizardPageBase : Implements IViewEx
     End Function
 
     ''' <summary>
-    ''' Mask checks run only while the rename option is selected, but the final blank check below
-    ''' runs in every mode. So an empty mask box blocks the page even when skip or overwrite is
-    ''' chosen.
+    ''' Mask checks, including the final blank check below, run only while the rename option is
+    ''' selected.
     ''' </summary>
     Private Function ValidateMaskTextBoxText(ByVal maskTextBoxText As String) As Boolean
         Dim resultantString As String
@@ -160,9 +161,14 @@ Friend Class FileOptionsPage : Inherits WizardPageBase : Implements IViewEx
             Else
                 If AlternateFileNameMaskTextBox.Text.Contains(m_OpeningCurlyBrace) Then
                     Try
-                        ' Path-illegal characters and the macro delimiters are stripped before
-                        ' ValidFileName is called. The mask is judged only on what remains, so
-                        ' these characters never cause a rejection here.
+                        ' A mask holding characters that are illegal in file names is refused.
+                        ' Path-illegal characters and the macro delimiters are then stripped before
+                        ' ValidFileName is called, and the mask is judged on what remains.
+                        If maskTextBoxText.IndexOfAny(m_PresentIllegalFileCharacters.ToCharArray()) >= 0 Then
+                            MessageBox.Show(String.Format(m_InvalidTextInTheFileMaskTextbox, m_SpecialCharacters), m_InformationMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            AlternateFileNameMaskTextBox.Focus()
+                            Return False
+                        End If
                         maskTextBoxText = maskTextBoxText.Replace(m_BackSlashCharacter, String.Empty)
                         maskTextBoxText = maskTextBoxText.Replace(m_ForwardSlashCharacter, String.Empty)
                         maskTextBoxText = maskTextBoxText.Replace(m_DoubleQuotesCharacter, String.Empty)
@@ -200,7 +206,7 @@ Friend Class FileOptionsPage : Inherits WizardPageBase : Implements IViewEx
         ' above. A mask made of nothing but opening braces or blanks fails here.
         resultantString = AlternateFileNameMaskTextBox.Text.Trim()
         resultantString = resultantString.Replace(m_OpeningCurlyBrace, String.Empty)
-        If String.IsNullOrWhiteSpace(resultantString) Then
+        If FileMaskRadioButton.Checked AndAlso String.IsNullOrWhiteSpace(resultantString) Then
             MessageBox.Show(m_EmptyMaskWithoutSpecialCharacters, m_InformationMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             valid = False
         End If
