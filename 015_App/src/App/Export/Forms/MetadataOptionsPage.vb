@@ -135,7 +135,7 @@ Public Class MetadataOptionsPage
                 metadataSettings.MetadataFileFormat = Lst.MetadataFileType.Mdb
             ElseIf XlsFileOptions.Checked = True Then
                 metadataSettings.MetadataFileFormat = Lst.MetadataFileType.Excel
-            ElseIf XmlFileOptions.Checked = True Then
+            ElseIf XmlFileOptions.Checked = True AndAlso metadataSettings.MetadataFileFormat <> Lst.MetadataFileType.Excel_XML Then
                 metadataSettings.MetadataFileFormat = Lst.MetadataFileType.XML
             ElseIf XmlFileOptions.Checked = True Then
                 metadataSettings.MetadataFileFormat = Lst.MetadataFileType.Excel_XML
@@ -237,7 +237,7 @@ Public Class MetadataOptionsPage
     End Sub
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim frm As New ColumnMappingDialog(ColumnMappingListView.Items, exportTask)
+        Using frm As New ColumnMappingDialog(ColumnMappingListView.Items, exportTask)
         If frm.ShowDialog(Me) = DialogResult.OK Then
             ' Rows are cleared before copying, so a failure part way leaves only the rows copied
             ' so far.
@@ -258,6 +258,7 @@ Public Class MetadataOptionsPage
                 ColumnMappingListView.EndUpdate()
             End Try
         End If
+        End Using
     End Sub
 End Class
 End Namespace
