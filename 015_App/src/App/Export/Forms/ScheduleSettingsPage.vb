@@ -199,9 +199,9 @@ Partial Public Class ScheduleSettingsPage
                 Return False
             End If
 
-            ' These comparisons are case-sensitive, so only the upper-case spellings are caught
+            ' These comparisons ignore case, so any spelling of the reserved name is caught
             ' here.
-            If txtExportTaskName.Text.Trim = "DEFAULT" Or txtExportTaskName.Text.Trim = "DEFAULT.SPLX" Then
+            If String.Equals(txtExportTaskName.Text.Trim, "DEFAULT", StringComparison.OrdinalIgnoreCase) Or String.Equals(txtExportTaskName.Text.Trim, "DEFAULT.SPLX", StringComparison.OrdinalIgnoreCase) Then
                 MessageBox.Show("Task name 'Default' is reserved. Please choose a different name.", strCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
@@ -279,10 +279,12 @@ Partial Public Class ScheduleSettingsPage
                 If ObjPasswordDialog.ShowDialog(Me.FindForm) = DialogResult.OK Then
                     IsDirty = True
                     ObjPasswordDialog.DoDataExchange(False)
+                    ObjPasswordDialog.Dispose()
                     ObjPasswordDialog = Nothing
                     ApplyChanges()
                     Return True
                 End If
+                ObjPasswordDialog.Dispose()
                 ObjPasswordDialog = Nothing
                 Return False
             End If
@@ -438,6 +440,7 @@ Partial Public Class ScheduleSettingsPage
             TaskSettings.ScheduleSettings.HasPasswordChanged = True
             ObjPasswordDialog.DoDataExchange(False)
         End If
+        ObjPasswordDialog.Dispose()
         ObjPasswordDialog = Nothing
 
     End Sub
@@ -452,6 +455,7 @@ Partial Public Class ScheduleSettingsPage
             ObjAdvancedSettings.DoDataExchange(False)
             UpdateScheduleDescription()
         End If
+        ObjAdvancedSettings.Dispose()
         ObjAdvancedSettings = Nothing
     End Sub
 
@@ -463,6 +467,7 @@ Partial Public Class ScheduleSettingsPage
             ObjSelectedMonths.DoDataExchange(False)
             UpdateScheduleDescription()
         End If
+        ObjSelectedMonths.Dispose()
         ObjSelectedMonths = Nothing
     End Sub
 
@@ -534,6 +539,7 @@ Partial Public Class ScheduleSettingsPage
 
         objManage = New ConnectionDialog
         objManage.ShowDialog(Me)
+        objManage.Dispose()
 
         ' The name is captured before ReadProfileList clears the list and selects index 0. If that
         ' profile was deleted in the dialog, restoring by name leaves nothing selected.
@@ -552,6 +558,7 @@ Partial Public Class ScheduleSettingsPage
         ' Reset icon according to specific user
         If (CredentialHelper.ProfileExists(ProfileList.Text)) Then
             ProfilePictureBox.Visible = False
+            ProfilePictureBox.Tag = String.Empty
         Else
             ProfilePictureBox.Visible = True
             ProfilePictureBox.Tag = "show"
@@ -749,6 +756,7 @@ Partial Public Class ScheduleSettingsPage
                     GroupNodeList = xmlDoc.GetElementsByTagName("Job")
                     If GroupNodeList IsNot Nothing Then
                         For Each GroupNode As XmlElement In GroupNodeList
+                          If GroupNode.HasAttribute("Category") Then
                             Dim GroupName As String
                             Dim CategoryColor As Color = New Color
                             GroupName = GroupNode.Attributes("Category").Value
@@ -757,6 +765,7 @@ Partial Public Class ScheduleSettingsPage
                             ' like "Red".
                             CategoryColor = CType(converter.ConvertFromString(GroupNode.Attributes("Color").Value), Color)
                             GroupList.Items.Add(New GroupItem(CategoryColor, GroupName))
+                          End If
                         Next
                     End If
                 End Using
@@ -884,7 +893,7 @@ Partial Public Class ScheduleSettingsPage
                     ScheduleDescription = ScheduleDescription & " the " & LCase(Me.cmbWeekPart.Text) & " " & Me.cmbDayOfWeek.Text.Substring(0, 3)
                 End If
                 Months = "Jan, Feb, Mar, Apr, May, Jun, Jul, Aug, Sep, Oct, Nov, Dec"
-                MonthNames = TaskSettings.ScheduleSettings.SelectedMonths.Split("|"c)
+                MonthNames = TaskSettings.ScheduleSettings.SelectedMonths.Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
                 ' Fewer than 12 entries are listed by their first three letters. For example,
                 ' "JANUARY|MARCH" shows as "Jan, Mar".
                 If MonthNames.Length < 12 Then
@@ -1140,9 +1149,9 @@ Partial Public Class ScheduleSettingsPage
             Case 0 To 2
                 ' The time is saved in 24-hour form, for example 2:30 PM as "14:30:00", which
                 ' ParseTime reads back. It is saved only for indexes 0–3.
-                TaskSettings.ScheduleSettings.StartTime = Me.dtpStartTime.Value.ToString("HH:mm:ss")
+                TaskSettings.ScheduleSettings.StartTime = Me.dtpStartTime.Value.ToString("HH:mm:ss", CultureInfo.InvariantCulture)
             Case 3
-                TaskSettings.ScheduleSettings.StartTime = Me.dtpStartTime.Value.ToString("HH:mm:ss")
+                TaskSettings.ScheduleSettings.StartTime = Me.dtpStartTime.Value.ToString("HH:mm:ss", CultureInfo.InvariantCulture)
         End Select
 
         'Save Group Info
@@ -1180,7 +1189,7 @@ Partial Public Class ScheduleSettingsPage
                     ' task ends up in only one category.
                     For Each GroupNode As XmlElement In GroupNodeList
 
-                        For Each node As XmlElement In GroupNode.ChildNodes
+                        For Each node As XmlNode In GroupNode.ChildNodes
                             If node.InnerText = TaskSettings.GetTaskName() Then
                                 nodeVal = node
                                 blnFound = True
@@ -1209,7 +1218,7 @@ Partial Public Class ScheduleSettingsPage
                     For Each GroupNode As XmlElement In GroupNodeList
                         ' "[None]" is never in the file. Choosing it only removes the old
                         ' membership.
-                        If GroupNode.Attributes("Category").Value = TaskSettings.Category Then
+                        If GroupNode.HasAttribute("Category") AndAlso GroupNode.GetAttribute("Category") = TaskSettings.Category Then
                             Dim CreateNewNode As XmlWriter
                             CreateNewNode = xmlDoc.DocumentElement.GetElementsByTagName("Job")(intIndex).CreateNavigator.AppendChild()
                             ' This appends a <Job>task name</Job> child to the matching category.
@@ -1329,7 +1338,9 @@ Partial Public Class ScheduleSettingsPage
                 rectColor.Height = e.Bounds.Height - 5
 
                 ' Draw the color rectangle
-                e.Graphics.FillRectangle(New SolidBrush(ObjItem.Color), rectColor)
+                Using ColorBrush As New SolidBrush(ObjItem.Color)
+                    e.Graphics.FillRectangle(ColorBrush, rectColor)
+                End Using
                 ' The text begins at Bounds.X + rect.X + 15 + 5. For Bounds.X of 0 that is 22,
                 ' which is 5 px right of the swatch. It is centered vertically as (Height −
                 ' Font.Height) / 2.
