@@ -453,8 +453,11 @@ Namespace App.Export.Forms
                 ' Redraw stays locked until the Finally block releases it.
                 AppEnvironment.NativeHandles.LockWindowUpdate(Me.ItemsToImportGrid.Handle)
 
-                Me.ItemsToImportGrid.Rows.Remove(Me.ItemsToImportGrid.SelectedRows(0))
-                Me.TaskSettings.GetContent().RemoveRowForFileSystem(CType(Me.ItemsToImportGrid.SelectedRows(0).Cells(0).Value, String), CType(Me.ItemsToImportGrid.SelectedRows(0).Cells(1).Value, String))
+                Dim selectedRow As DataGridViewRow = Me.ItemsToImportGrid.SelectedRows(0)
+                Dim selectedSNo As String = CType(selectedRow.Cells(0).Value, String)
+                Dim selectedUrl As String = CType(selectedRow.Cells(1).Value, String)
+                Me.ItemsToImportGrid.Rows.Remove(selectedRow)
+                Me.TaskSettings.GetContent().RemoveRowForFileSystem(selectedSNo, selectedUrl)
                 Me.RemoveButton.Enabled = Me.ItemsToImportGrid.Rows.Count > 0
                 Me.RemoveAllButton.Enabled = Me.ItemsToImportGrid.Rows.Count > 0
             Catch ex As Exception
