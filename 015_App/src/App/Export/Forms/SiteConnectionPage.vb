@@ -441,7 +441,8 @@ Public Class SiteConnectionPage
             If soapEx.InnerException IsNot Nothing Then
                 ' A SOAP fault carries its readable message in Detail, so its inner text is shown
                 ' instead of the generic exception text.
-                If TypeOf soapEx.InnerException Is System.Web.Services.Protocols.SoapException Then
+                If TypeOf soapEx.InnerException Is System.Web.Services.Protocols.SoapException AndAlso _
+                    DirectCast(soapEx.InnerException, System.Web.Services.Protocols.SoapException).Detail IsNot Nothing Then
                     lastError = DirectCast(soapEx.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
                 Else
                     lastError = soapEx.InnerException.Message
