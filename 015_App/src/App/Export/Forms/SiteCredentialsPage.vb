@@ -254,6 +254,7 @@ Public Class SiteCredentialsPage
             End If
         Catch ex As Exception
             LogManager.Instance().WriteToLog(SPListX.Export, ProvideDetailValidateError, ex.Message)
+            Return False
         End Try
         Return True
 
