@@ -186,6 +186,7 @@ Public Class ExportConditionForm
     Private Sub BuildFieldCollection(ByVal taskSettings As TaskSettings)
 
         FieldCombo.Items.Clear()
+        sPath.Clear()
         Dim fieldname As FieldNameCollection
         Try
             If list Then
@@ -576,7 +577,7 @@ Public Class ExportConditionForm
     ''' </summary>
     Private Function ValidateRuleInput() As Object
         Dim selectedField As FieldItem = Nothing
-        Dim i As Integer = 0
+        Dim i As Double = 0
         Dim isValid As Boolean = False
         Try
             If FieldCombo.SelectedItem IsNot Nothing Then selectedField = FieldCombo.SelectedItem
@@ -1245,6 +1246,7 @@ Public Class ExportConditionForm
         If frmList.ShowDialog() = DialogResult.OK Then
             BuildFieldCollection(_taskSettings)
         End If
+        frmList.Dispose()
 
     End Sub
 
