@@ -223,6 +223,7 @@ Public Class ExportReport
         m_Sb.AppendLine(StringTable.DecodeAt27078Len18())
     End Sub
     Private Sub WriteTargetSettings(ByVal pTask As Exporting.Model.TaskSettings)
+        Dim isExportText As Boolean = False
         Try
             ' The permissions section appears only when a metadata file is created and permissions
             ' are enabled.
@@ -230,6 +231,7 @@ Public Class ExportReport
                 WriteTableStartTag()
                 WriteCollapsibleHeader(StringTable.DecodeAt64906Len36())
                 WriteTBodyStartTag()
+                isExportText = True
                 ' Not exporting permissions replaces all of the detail rows with a single row.
                 If pTask.PermissionOptions.DonotExportPermission Then
                     WriteGridRow(StringTable.DecodeAt26416Len26(), StringTable.DecodeAt25734Len50())
@@ -270,8 +272,10 @@ Public Class ExportReport
         Catch ex As Exception
             Logging.ErrorLogger.GetInstance.WriteToLog(StringTable.TargetSettingsLogSource(), StringTable.DecodeAt13128Len46(), ex.Message)
         Finally
-            WriteTBodyEndTag()
-            WriteTableEndTag()
+            If isExportText Then
+                WriteTBodyEndTag()
+                WriteTableEndTag()
+            End If
 
         End Try
     End Sub
@@ -279,6 +283,7 @@ Public Class ExportReport
         m_Sb.AppendLine(StringTable.DecodeAt33034Len8())
     End Sub
     Private Sub WriteTargetFilesSettings(ByVal pTask As Exporting.Model.TaskSettings)
+        Dim isExportText As Boolean = False
         Try
             ' Appears only when physical files are exported. With packaging on, the document-set
             ' option is checked before the file-version option, and with neither set no packaging
@@ -287,6 +292,7 @@ Public Class ExportReport
                 WriteTableStartTag()
                 WriteCollapsibleHeader(StringTable.DecodeAt12454Len52())
                 WriteTBodyStartTag()
+                isExportText = True
                 If pTask.CompressionSettings.EnablePackaging Then
                     If pTask.CompressionSettings.EnableDocumentSetPackaging Then
                         WriteGridRow(StringTable.DecodeAt11854Len62(), StringTable.DecodeAt10600Len26())
@@ -300,8 +306,10 @@ Public Class ExportReport
         Catch ex As Exception
             Logging.ErrorLogger.GetInstance.WriteToLog(StringTable.TargetSettingsLogSource(), StringTable.DecodeAt44746Len44(), ex.Message)
         Finally
-            WriteTBodyEndTag()
-            WriteTableEndTag()
+            If isExportText Then
+                WriteTBodyEndTag()
+                WriteTableEndTag()
+            End If
         End Try
     End Sub
     ''' <summary>
@@ -1038,6 +1046,7 @@ Public Class ExportReport
     ''' shown, even if ApplyExportCondition is True.
     ''' </summary>
     Private Sub WriteListSettings(ByVal pTask As Exporting.Model.TaskSettings)
+        Dim isExportText As Boolean = False
         Try
             If Not pTask.ListRuleSettings Is Nothing Then
                 Dim ruleSetting As Exporting.Model.MetadataRuleSettings
@@ -1046,6 +1055,7 @@ Public Class ExportReport
                 WriteTableStartTag()
                 WriteCollapsibleHeader(StringTable.ListRulesHeader())
                 WriteTBodyStartTag()
+                isExportText = True
 
                 ' And evaluates both operands, so MetadataRules.Count is read even when
                 ' ApplyExportCondition is False.
@@ -1072,19 +1082,23 @@ Public Class ExportReport
         Catch ex As Exception
             Logging.ErrorLogger.GetInstance.WriteToLog(StringTable.TargetSettingsLogSource(), StringTable.RulesLogAction(), ex.Message)
         Finally
-            WriteTBodyEndTag()
-            WriteTableEndTag()
+            If isExportText Then
+                WriteTBodyEndTag()
+                WriteTableEndTag()
+            End If
         End Try
     End Sub
     Private Sub WriteFolderSubfolderSettings(ByVal pTask As Exporting.Model.TaskSettings)
+        Dim isExportText As Boolean = False
         Try
-            If Not pTask.FolderMetadataRules Is Nothing Then
+            If Not pTask.FolderRuleSettings Is Nothing Then
                 Dim ruleSetting As Exporting.Model.FolderRuleSettings
                 ruleSetting = pTask.FolderRuleSettings
 
                 WriteTableStartTag()
                 WriteCollapsibleHeader(StringTable.FolderRulesHeader())
                 WriteTBodyStartTag()
+                isExportText = True
 
                 ' Same rule as for lists: rules are listed only when the condition is applied and
                 ' at least one folder rule exists.
@@ -1111,8 +1125,10 @@ Public Class ExportReport
         Catch ex As Exception
             Logging.ErrorLogger.GetInstance.WriteToLog(StringTable.TargetSettingsLogSource(), StringTable.RulesLogAction(), ex.Message)
         Finally
-            WriteTBodyEndTag()
-            WriteTableEndTag()
+            If isExportText Then
+                WriteTBodyEndTag()
+                WriteTableEndTag()
+            End If
         End Try
     End Sub
     ''' <summary>
@@ -1120,6 +1136,7 @@ Public Class ExportReport
     ''' ItemRuleSettings is Nothing.
     ''' </summary>
     Private Sub WriteItemSettings(ByVal pTask As Exporting.Model.TaskSettings)
+        Dim isExportText As Boolean = False
         Try
             If Not pTask.ItemRuleSettings Is Nothing Then
                 Dim ruleSetting As Exporting.Model.ItemRuleSettings
@@ -1128,6 +1145,7 @@ Public Class ExportReport
                 WriteTableStartTag()
                 WriteCollapsibleHeader(StringTable.ItemRulesHeader())
                 WriteTBodyStartTag()
+                isExportText = True
 
                 If ruleSetting.ApplyExportCondition And pTask.ItemMetadataRules.Count > 0 Then
                     WriteGridRow(StringTable.ApplyRuleLabel(), StringTable.ApplyRuleText())
@@ -1151,8 +1169,10 @@ Public Class ExportReport
         Catch ex As Exception
             Logging.ErrorLogger.GetInstance.WriteToLog(StringTable.TargetSettingsLogSource(), StringTable.RulesLogAction(), ex.Message)
         Finally
-            WriteTBodyEndTag()
-            WriteTableEndTag()
+            If isExportText Then
+                WriteTBodyEndTag()
+                WriteTableEndTag()
+            End If
         End Try
     End Sub
     ''' <summary>
