@@ -51,7 +51,7 @@ Public Class FieldMappingForm
                 If Not ContainsDefaultColumn() Then
                     _IsItemExists = ExistsInGrid(FieldNameTextBox.Text.Trim, gridView)
                     If Not _IsItemExists Then
-                        gridView.Rows.Add(FieldNameTextBox.Text, FieldTypeComboBox.Text)
+                        gridView.Rows.Add(FieldNameTextBox.Text.Trim, FieldTypeComboBox.Text)
                         FieldNameTextBox.Text = ""
                         FieldTypeComboBox.Text = "Text"
                         If gridView.Rows.Count > 0 Then
@@ -129,7 +129,7 @@ Public Class FieldMappingForm
     Public Function UpdateExistingRow(ByVal _dgrdView As DataGridView)
         Dim _RowIndex As Integer
         For _RowIndex = 0 To _dgrdView.Rows.Count - 1
-            If (_dgrdView.Item(0, _RowIndex).Value.Equals(FieldNameTextBox.Text)) Then
+            If (_dgrdView.Item(0, _RowIndex).Value.Equals(FieldNameTextBox.Text.Trim)) Then
                 _dgrdView.Item(1, _RowIndex).Value = FieldTypeComboBox.Text
                 Exit For
             End If
