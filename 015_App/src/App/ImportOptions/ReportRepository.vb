@@ -74,7 +74,7 @@ Public Class ReportRepository
         Dim reportInformation As New List(Of String())
         Try
             Using con As OleDbConnection = New OleDbConnection(connectionString)
-                Dim selectCommand As String = String.Concat(StringTable.FilterQueryStart(), savesReportsLibraryName, StringTable.FilterQueryMiddle(), saveFieldForTitleName, StringTable.FilterQueryEnd())
+                Dim selectCommand As String = String.Concat(StringTable.FilterQueryStart(), savesReportsLibraryName, StringTable.FilterQueryMiddle(), saveFieldForTitleName.Replace("'", "''"), StringTable.FilterQueryEnd())
                 Dim cmd As OleDbCommand = New OleDbCommand
                 cmd.CommandText = selectCommand
                 cmd.Connection = con
