@@ -8,7 +8,7 @@ Imports System.Net
 Namespace ItemImport
 Public Class AdCredentialForm
     Private WithEvents processStatusUpdater As New WizardViews.ProcessStatusReporter(False)
-    Private currentCredential As New ADCredentialsInformaitons
+    Private currentCredential As ADCredentialsInformaitons
 
 
     Public Sub New()
@@ -35,7 +35,7 @@ Public Class AdCredentialForm
                         ConfigHelpers.CredentialStore.SaveCredential(Me.ProfileManagerComboBox.Text, Me.PasswordTextBox.Text.Trim())
                     End If
                     ' This is set before the file is written. If Load or Save throws, the error is
-                    ' only logged and the dialog still returns OK.
+                    ' logged and the result is reset so the dialog does not return OK.
                     DialogResult = Windows.Forms.DialogResult.OK
                     AD_Obj = ConfigHelpers.SettingsFileStore(Of ADSettings).Load(ConfigHelpers.AppDataPaths.GetAppDataPath() & "\" & ADFILENAME)
                     ' Load may return Nothing. A new settings object then holds the first entry.
@@ -55,10 +55,10 @@ Public Class AdCredentialForm
                     End If
                     DialogResult = Windows.Forms.DialogResult.OK
                     AD_Obj = ConfigHelpers.SettingsFileStore(Of ADSettings).Load(ConfigHelpers.AppDataPaths.GetAppDataPath() & "\" & ADFILENAME)
-                    ' The entry is found by the original domain name, and only the first match is
-                    ' changed. The domain box is disabled on edit, so this key does not change.
+                    ' The entry is found by the original domain and server names, and only the first
+                    ' match is changed. Both boxes are disabled on edit, so this key does not change.
                     For Each x As ADCredentialsInformaitons In AD_Obj.ActiveDirectoryCredential
-                        If currentCredential.DomainName = x.DomainName Then
+                        If currentCredential.DomainName = x.DomainName AndAlso currentCredential.ServerName = x.ServerName Then
                             x.DomainName = Me.DomainNameTextBox.Text.Trim
                             x.ProfileName = Me.ProfileManagerComboBox.Text.Trim
                             x.ServerName = Me.ServerNameTextBox.Text.Trim
@@ -73,6 +73,7 @@ Public Class AdCredentialForm
             Catch ex As Exception
                 ' No message is shown here. The failure goes only to the log.
                 Logging.ErrorLogger.GetInstance().WriteToLog(Me.Text, "Add credential updating scenario.", ex.Message)
+                DialogResult = Windows.Forms.DialogResult.None
             End Try
         End If
     End Sub
