@@ -14,6 +14,11 @@ Public Class CategoryColorForm
     ''' test membership and must be updated whenever an item is added to cbColor.
     ''' </summary>
     Private colorNames As List(Of String) = New List(Of String)
+    ''' <summary>
+    ''' Names of category elements whose color could not be read. They are not shown in the grid
+    ''' and are kept in the file when the grid is saved.
+    ''' </summary>
+    Private skippedNames As List(Of String) = New List(Of String)
 
 #Region " Constructor "
 
@@ -55,8 +60,8 @@ Public Class CategoryColorForm
                                 Dim clrConvt As ColorConverter = New ColorConverter
                                 ' A row is added only after its color string converts, so every
                                 ' Tag in the grid can be passed to ConvertFromString again. A
-                                ' missing attribute or an unparsable value throws to the outer
-                                ' Catch, which stops the load; rows added before it stay.
+                                ' missing attribute or an unparsable value is logged, that element
+                                ' is skipped and its name kept in skippedNames, and loading goes on.
                                 clr = CType(clrConvt.ConvertFromString(node.Attributes(StringTable.ColorAttributeName()).Value), Color)
                                 backbrush = New SolidBrush(clr)
                                 ' The fill is clipped to the bitmap. The border at (3,3) sized
@@ -68,6 +73,9 @@ Public Class CategoryColorForm
                                 ObjRow.Tag = node.Attributes(StringTable.ColorAttributeName()).Value
                                 Me.CategoriesGrid.Rows.Add(ObjRow)
                                 backbrush.Dispose()
+                            Catch loadEx As Exception
+                                Logging.ErrorLogger.GetInstance().WriteToLog(StringTable.CategoryFormName(), StringTable.RetrieveCategoriesLogText(), loadEx.Message)
+                                skippedNames.Add(node.GetAttribute(StringTable.GetTableText179()))
                             Finally
                                 If Not (gphgs Is Nothing) Then
                                     DirectCast(gphgs, IDisposable).Dispose()
@@ -134,7 +142,7 @@ Public Class CategoryColorForm
                         Exit For
                     End If
                 Next
-                If IsExist = False Then
+                If IsExist = False AndAlso Not skippedNames.Contains(RowXml.GetAttribute(StringTable.GetTableText179())) Then
                     deleted_List.Add(RowXml)
                 End If
             Next
@@ -148,6 +156,7 @@ Public Class CategoryColorForm
             Category_tree.Save(filepath)
         Catch ex As Exception
             Logging.ErrorLogger.GetInstance().WriteToLog(StringTable.CategoryFormName(), StringTable.SaveCategoriesLogText(), ex.Message)
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -256,7 +265,9 @@ Public Class CategoryColorForm
                 View.Height = e.Bounds.Height - 5
                 ' The Color.Empty item is drawn as text only, with no swatch.
                 If Not (col_item.Name = StringTable.DecodeAt96792Len28()) Then
-                    e.Graphics.FillRectangle(New SolidBrush(col_item.Color), View)
+                    Using swatch As New SolidBrush(col_item.Color)
+                        e.Graphics.FillRectangle(swatch, View)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, View)
                 End If
                 Dim text As Brush = SystemBrushes.WindowText
@@ -307,10 +318,20 @@ Public Class CategoryColorForm
                             Next
                         End If
                     Else
-                        ' When the dialog is cancelled, item 0 is selected. This re-enters the
-                        ' handler and recolors the selected row to item 0 whenever the row's Tag
-                        ' differs.
-                        cbColor.SelectedIndex = 0
+                        ' When the dialog is cancelled, the selected row's own color is selected
+                        ' again, so the row keeps its color. Without a selected row, item 0 is
+                        ' selected.
+                        If CategoriesGrid.SelectedRows.Count > 0 Then
+                            For Each coldia As Object In cbColor.Items
+                                Dim selTd As NamedColor = CType(coldia, NamedColor)
+                                If selTd.Name = CategoriesGrid.SelectedRows(0).Tag Then
+                                    cbColor.SelectedItem = coldia
+                                    Exit For
+                                End If
+                            Next
+                        Else
+                            cbColor.SelectedIndex = 0
+                        End If
                     End If
                 Else
                     ' This guard stops CategoriesGrid_SelectionChanged, which sets the combo to
@@ -416,10 +437,14 @@ Public Class CategoryColorForm
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
-        ' Save errors are logged inside SaveCategoryPrp, so the dialog still closes with OK even
-        ' if nothing was written.
-        SaveCategoryPrp()
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        ' Save errors are logged inside SaveCategoryPrp and shown here, and the dialog then stays
+        ' open.
+        Try
+            SaveCategoryPrp()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+        Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 #End Region
 
