@@ -167,6 +167,8 @@ Public Class CredentialManagerForm
                     End Try
 
                 End If
+                '' Free resources
+                aDInformation.Dispose()
             End If
         Catch ex As Exception
             '' Write error log
