@@ -97,6 +97,9 @@ Public Class ExportRuleForm
         Try
             Dim result As Boolean = True
             Dim rowItem As New FilterRowControls()
+            If Not String.IsNullOrEmpty(propertyCombo.Text) AndAlso Not ValidateRow(False) Then
+                Exit Sub
+            End If
             If isFolderRule Then
                 ' The saved rules for this mode are replaced wholesale. These flags are set even
                 ' when no row ends up being saved.
@@ -288,6 +291,10 @@ Public Class ExportRuleForm
                     rowNumber = matchingRows.First().Count
                     filterRows.Remove(matchingRows.First())
                     Dim index As Object = ControlPanel.Controls.IndexOf(updater)
+                    Dim removedControls As New List(Of Control)
+                    For k As Integer = index - 8 To index
+                        removedControls.Add(ControlPanel.Controls(k))
+                    Next
                     ControlPanel.Controls.RemoveAt(index)
                     ControlPanel.Controls.RemoveAt(index - 1)
                     ControlPanel.Controls.RemoveAt(index - 2)
@@ -297,6 +304,9 @@ Public Class ExportRuleForm
                     ControlPanel.Controls.RemoveAt(index - 6)
                     ControlPanel.Controls.RemoveAt(index - 7)
                     ControlPanel.Controls.RemoveAt(index - 8)
+                    For Each removedControl As Control In removedControls
+                        removedControl.Dispose()
+                    Next
                     ' Count is 1-based, so this starts at the removed row's old list position and
                     ' renumbers the rows after it. For example, deleting row 2 of 4 turns the old
                     ' rows 3 and 4 into rows 2 and 3, with their control names suffixed to match.
@@ -459,8 +469,8 @@ Public Class ExportRuleForm
 
             Else
                 RefreshRowControls(sender)
+                valueTextBox.Text = String.Empty
             End If
-            valueTextBox.Text = String.Empty
         Catch ex As Exception
             ErrorLogger.GetInstance().WriteToLog(StringTable.DecodeAt82504Len52(), StringTable.PropertyChangedMethodName(), ex.Message)
         End Try
@@ -553,7 +563,7 @@ Public Class ExportRuleForm
     End Sub
 
     Private Sub FieldTypeCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Not String.IsNullOrEmpty(propertyCombo.Text) Then
+        If Object.Equals(sender, fieldTypeCombo) AndAlso Not String.IsNullOrEmpty(propertyCombo.Text) Then
             ' A field name typed into the editing row that matches no entry becomes a user field.
             ' It is added to the property list and, once, to the saved FieldNameCollection.
             Dim value As IEnumerable(Of FieldEntry) = (From comoboItem As FieldEntry In fieldEntries Where comoboItem.DisplayName.Equals(propertyCombo.Text, StringComparison.InvariantCultureIgnoreCase) Select comoboItem)
@@ -580,8 +590,8 @@ Public Class ExportRuleForm
             End If
             RefreshRowControls(propertyCombo)
         Else
-            ' An empty editing-row property means the change came from a committed row's type
-            ' combo.
+            ' Any other sender is a committed row's type combo, or the editing row's with no
+            ' field.
             Dim value As IEnumerable(Of FilterRowControls) = (From row As FilterRowControls In filterRows Where Object.Equals(sender, row.FieldType) Select row)
             If value.Count > 0 Then
                 Dim rowItem As New FilterRowControls()
@@ -626,7 +636,7 @@ Public Class ExportRuleForm
                     rowItem.OperatorValue.Items.Remove(StringTable.DecodeAt398Len14())
                 End If
 
-                If rowItem.FieldType.Text.Equals(StringTable.DecodeAt14928Len12()) OrElse propertyCombo.Text.Equals(StringTable.GetTableText223()) OrElse propertyCombo.Text.Equals(StringTable.SystemFieldName6()) OrElse rowItem.FieldType.Text.Equals(StringTable.DecodeAt34730Len16()) OrElse rowItem.FieldType.Text.Equals(StringTable.DecodeAt62742Len16()) Then
+                If rowItem.FieldType.Text.Equals(StringTable.DecodeAt14928Len12()) OrElse rowItem.PropertyValue.Text.Equals(StringTable.GetTableText223()) OrElse rowItem.PropertyValue.Text.Equals(StringTable.SystemFieldName6()) OrElse rowItem.FieldType.Text.Equals(StringTable.DecodeAt34730Len16()) OrElse rowItem.FieldType.Text.Equals(StringTable.DecodeAt62742Len16()) Then
                     rowItem.OperatorValue.Items.Remove(StringTable.DecodeAt28882Len22())
                     rowItem.OperatorValue.Items.Remove(StringTable.GetTableText045())
                 Else
@@ -677,11 +687,21 @@ Public Class ExportRuleForm
     Private Sub PropertyCombo_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             RefreshRowControls(sender, True)
+            ' Only the editing row's typed name can become a new field.
+            If Not Object.Equals(sender, propertyCombo) Then
+                Exit Sub
+            End If
             Dim newField As FieldEntry = fieldEntries.Find(Function(c) c.DisplayName.Equals(propertyCombo.Text, StringComparison.InvariantCultureIgnoreCase))
             If newField IsNot Nothing Then
+                If Not String.IsNullOrEmpty(Me.previousFieldName) Then
+                    fieldEntries.RemoveAll(Function(c) c.DisplayName.Equals(Me.previousFieldName, StringComparison.InvariantCultureIgnoreCase))
+                    currentSettings.FieldNameCollection.RemoveAll(Function(z) z.DisplayName.Equals(Me.previousFieldName, StringComparison.InvariantCultureIgnoreCase))
+                    Me.previousFieldName = String.Empty
+                End If
                 fieldTypeCombo.Text = newField.FieldType
             Else
-                ' previousFieldName is empty only before the first unknown keystroke of a row.
+                ' previousFieldName is empty before the first unknown keystroke of a row, or
+                ' after the typed name matched an existing entry.
                 ' ValidateRow clears it on success, so the next row starts a fresh entry instead
                 ' of renaming this one.
                 If String.IsNullOrEmpty(Me.previousFieldName) Then
@@ -879,8 +899,8 @@ Public Class ExportRuleForm
                             If DateTime.TryParse(connector.Trim(charsToTrim), formedDate) Then
                                 Dim translateToUTC As DateTime = formedDate.AddMinutes(- SecondsBias)
                                 connector = translateToUTC.Date.ToString(StringTable.DateFormat())
+                                valueDatePicker.Value = formedDate
                             End If
-                            valueDatePicker.Value = formedDate
                         End If
                         operatorCombo.Text = constant
                     End If
@@ -924,10 +944,10 @@ Public Class ExportRuleForm
             Dim displayRuleString As String
             Dim queryRuleString As String
             Dim collectionItem As FieldEntry
-            ' A name that was typed rather than picked is looked up by exact, case-sensitive
-            ' display name. If nothing matches, no rule is added.
+            ' A name that was typed rather than picked is looked up by display name, ignoring
+            ' case. If nothing matches, no rule is added.
             If rowItem.PropertyValue.SelectedItem Is Nothing Then
-                collectionItem = fieldEntries.Find(Function(c) c.DisplayName.Equals(rowItem.PropertyValue.Text))
+                collectionItem = fieldEntries.Find(Function(c) c.DisplayName.Equals(rowItem.PropertyValue.Text, StringComparison.InvariantCultureIgnoreCase))
             Else
                 collectionItem = CType(rowItem.PropertyValue.SelectedItem, FieldEntry)
             End If
@@ -1576,6 +1596,9 @@ Public Class ExportRuleForm
 
             ' Everything gathered above is discarded here together with the controls.
             filterRows.Clear()
+            While ControlPanel.Controls.Count > 0
+                ControlPanel.Controls(0).Dispose()
+            End While
             ControlPanel.Controls.Clear()
             rowIndex = 0
             AddFilterRow()
