@@ -204,8 +204,8 @@ Partial Class FavoritesForm
         '
         Me.AdvancedFilterImageList.ImageStream = CType(resources.GetObject("AdvancedFilterImageList.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.AdvancedFilterImageList.TransparentColor = System.Drawing.Color.Magenta
-        Me.AdvancedFilterImageList.Images.SetKeyName(0, "")
-        Me.AdvancedFilterImageList.Images.SetKeyName(1, "")
+        Me.AdvancedFilterImageList.Images.SetKeyName(0, "RemoveFavorite.gif")
+        Me.AdvancedFilterImageList.Images.SetKeyName(1, "RemoveFavoriteDisabled.gif")
         '
         'RemoveFavoriteButton
         '
