@@ -107,9 +107,11 @@ Public Class FavoritesForm
                         ' text is appended, so a renamed entry moves to the end of its list.
                         favorites.SharePointUrl.Remove(selectedNodeText)
                         favorites.SharePointUrl.Add(nodeText)
+                        If targetNode.Equals(defaultSharePointNode) Then favorites.DefaultSharePointFavorite = nodeText
                     ElseIf targetNode.Parent.Equals(fileSystemRootNode) Then
                         favorites.FileSystemUrl.Remove(selectedNodeText)
                         favorites.FileSystemUrl.Add(nodeText)
+                        If targetNode.Equals(defaultFileSystemNode) Then favorites.DefaultFileSystemFavorite = nodeText
                     End If
                 End If
             End If
@@ -212,6 +214,16 @@ Public Class FavoritesForm
                 End Try
             Next
             'fselected loop completion
+            'set radiobutton
+            FavoritesRadioButton.Checked = favorites.UseFavoritesAsSuggestions
+
+            If (defaultSharePointNode IsNot Nothing) Then
+                defaultSharePointNode.NodeFont = defaultNodeFont
+            End If
+
+            If (defaultFileSystemNode IsNot Nothing) Then
+                defaultFileSystemNode.NodeFont = defaultNodeFont
+            End If
         Catch ex As Exception
             ErrorLogger.GetInstance().WriteToLog(My.Resources.ManageFavoritesForm, My.Resources.spnodeadd, ex.Message)
         End Try
@@ -417,7 +429,7 @@ Public Class FavoritesForm
             If Not (Array.Exists(Of String)(exUrls, AddressOf MatchesCurrentUrl)) Then
                 If (FavoritesForm.IsValidLocalPath(favoriteText)) Then
                     'check overall limit
-                    If (exUrls.Length <= 100) Then
+                    If (exUrls.Length < settingsToUpdate.FavoritesMaxLimit) Then
                         settingsToUpdate.FileSystemUrl.Add(favoriteText)
                     Else
                         ErrorLogger.GetInstance().WriteToLog(My.Resources.ManageFavoritesForm, My.Resources.favaddfile, My.Resources.favmxlimit)
@@ -439,7 +451,7 @@ Public Class FavoritesForm
             If Not (Array.Exists(Of String)(spUrls, AddressOf MatchesCurrentUrl)) Then
                 If (FavoritesForm.IsValidSharePointUrl(favoriteText)) Then
                     'check overall limit
-                    If (spUrls.Length <= 100) Then
+                    If (spUrls.Length < settingsToUpdate.FavoritesMaxLimit) Then
                         settingsToUpdate.SharePointUrl.Add(favoriteText)
                     Else
                         ' Reaching the limit here also shows a message box, which the file system
@@ -514,16 +526,6 @@ Public Class FavoritesForm
             ' resource text to start Fillfavorites.
             processStatusUpdater.QueueTask(Me, My.Resources.FillFavorites, Nothing)
 
-            'set radiobutton
-            FavoritesRadioButton.Checked = favorites.UseFavoritesAsSuggestions
-
-            If (defaultSharePointNode IsNot Nothing) Then
-                defaultSharePointNode.NodeFont = defaultNodeFont
-            End If
-
-            If (defaultFileSystemNode IsNot Nothing) Then
-                defaultFileSystemNode.NodeFont = defaultNodeFont
-            End If
             ' Index 0 selects SharePoint, and SelectedIndexChanged also sets the suggestion source
             ' for it.
             SelectFavoritesComboBox.SelectedIndex = 0
