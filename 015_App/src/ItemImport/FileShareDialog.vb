@@ -13,9 +13,10 @@ Public Class FileShareDialog
         Me.dt = dt
     End Sub
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        Dim newRow As DataRow = Nothing
         Try
             If (ValidateInfo()) Then
-                Dim newRow As DataRow = dt.NewRow()
+                newRow = dt.NewRow()
                 newRow("FileShare") = tbFileShareName.Text.Trim()
                 newRow("ProfileName") = ProfileNameComboBox.Text.Trim()
                 dt.Rows.Add(newRow)
@@ -37,15 +38,19 @@ Public Class FileShareDialog
                 ' A credential already stored under this profile name is kept; the typed password
                 ' is saved only for a new profile.
                 If Not StoredCredential.Exists(ProfileNameComboBox.Text.Trim(), StoredCredentialType.DomainPassword) Then
-                    CredentialStore.RegisterCredentials(ProfileNameComboBox.Text.Trim(), tbPassword.Text.Trim())
+                    CredentialStore.RegisterCredentials(ProfileNameComboBox.Text.Trim(), tbPassword.Text)
                 End If
                 ' OK_Button has no DialogResult of its own, so the dialog closes only here, after
                 ' every step succeeds.
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
         Catch ex As Exception
-            ' Failures are only logged; the dialog stays open and shows no message.
+            ' Failures are logged and shown; the new row is taken back out and the dialog stays open.
             ErrorLogger.Instance.WriteToLog("FileShareDialog", "OK_Button_Click", ex.Message)
+            If newRow IsNot Nothing AndAlso newRow.RowState <> DataRowState.Detached Then
+                dt.Rows.Remove(newRow)
+            End If
+            MessageBox.Show(ex.Message, "Information", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
