@@ -187,7 +187,7 @@ Partial Public Class ItemImportForm
         End If
 
         ' With an empty tree both sides are Nothing, so Up is disabled.
-        If (selectedFolder Is SourceTreeView.TopNode) Then
+        If (selectedFolder Is If(SourceTreeView.Nodes.Count > 0, SourceTreeView.Nodes(0), Nothing)) Then
             UpToolStripButton.Enabled = False
         Else
             UpToolStripButton.Enabled = True
