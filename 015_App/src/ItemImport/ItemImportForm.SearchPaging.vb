@@ -284,10 +284,11 @@ Namespace ItemImport
             PageCountTextBox.Enabled = True
             'There is no Page count textbox when the total item count is less then 100(that is 1 page)
             PageCountTextBox.ReadOnly = _totalItemCount < 100
-            ' The total page count is one plus the whole hundreds, so 250 items give 3 pages. It
+            ' The total page count is one plus the whole hundreds before the last item, so 250
+            ' items give 3 pages and 200 give 2. It
             ' is recomputed after every search because the total comes from the latest query.
             _currentPage = 1 'Resetting the count of page
-            _currentPage += _totalItemCount \ 100
+            _currentPage += (_totalItemCount - 1) \ 100
             PageCountTextBox.Text = _currentPage2
             PageCountLabel.Text = StringTable.DecodeAt4990Len8() & _currentPage
         End Sub
@@ -645,7 +646,7 @@ Namespace ItemImport
                     ' the root and given the leading separator. The root itself leaves an empty
                     ' remainder and is dropped.
                     If treeNodeEnumerator.Current.StartsWith(rootPath, StringComparison.InvariantCultureIgnoreCase) Then
-                        relativePath = treeNodeEnumerator.Current.Replace(rootPath, [String].Empty)
+                        relativePath = treeNodeEnumerator.Current.Substring(rootPath.Length)
 
                         If Not String.IsNullOrEmpty(relativePath) Then
                             If Not relativePath.StartsWith(StringTable.GetTableText043()) Then
