@@ -137,12 +137,14 @@ Public Class NewCategoryForm
 
                 ' The picker entry has no real colour, so it gets no swatch.
                 If (Not (Item.Name = StringTable.DecodeAt96792Len28())) Then
-                    e.Graphics.FillRectangle(New SolidBrush(Item.Color), rect)
+                    Using swatchBrush As New SolidBrush(Item.Color)
+                        e.Graphics.FillRectangle(swatchBrush, rect)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, rect)
                 End If
 
                 Dim brush As Brush = SystemBrushes.WindowText
-                e.Graphics.DrawString(Item.Name, Font, brush, e.Bounds.X + rect.X + rect.Width + 2, CSng(e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2))
+                e.Graphics.DrawString(Item.Name, Font, brush, rect.X + rect.Width + 2, CSng(e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2))
 
                 ' &H200 is DrawItemState.NoFocusRect. The focus rectangle is drawn only when that
                 ' flag is clear.
