@@ -293,9 +293,9 @@ Public Class PagedExportForm
                             Else
                                 If j <> 2 Then
                                     If j < 2 Then
-                                        data(j - 1) = result(j)
+                                        data(j) = result(j)
                                     Else
-                                        data(j - 2) = result(j)
+                                        data(j - 1) = result(j)
                                     End If
                                 End If
                             End If
@@ -416,9 +416,9 @@ Public Class PagedExportForm
         ' Next stays enabled while this page ends before the total. Example: index 1000 and
         ' RecordCount 2500 gives 2000 < 2500.
         NextButton.Enabled = currentPageIndex + 1000 < RecordCount
-        ' This divides the total by the end of the current page and rounds any fraction up.
-        ' Example: 2500 / (1000 + 1000) = 1.25, which shows as 2.
-        recordcal = RecordCount / (currentPageIndex + 1000)
+        ' This divides the total by the page size and rounds any fraction up.
+        ' Example: 2500 / 1000 = 2.5, which shows as 3.
+        recordcal = RecordCount / DEFAULT_PAGE_READ_COUNT
 
         Dim recordcal1 As String
         recordcal1 = recordcal.ToString
