@@ -225,7 +225,7 @@ Public Class ProfileManagerForm
     ''' Handles add button click
     ''' </summary>
     Private Sub AddButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
-        Dim addProfileForm As New AddProfileDialog()
+        Using addProfileForm As New AddProfileDialog()
 
         ' Opening add profile dialog
         If (addProfileForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
@@ -265,6 +265,7 @@ Public Class ProfileManagerForm
             ChangeUIStatusByButtonStates()
 
         End If
+        End Using
     End Sub
 
     ''' <summary>
