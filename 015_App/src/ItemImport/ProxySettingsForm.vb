@@ -65,7 +65,7 @@ Public Class ProxySettingsForm
     End Sub
 
     Private Sub profileManagerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles profileManagerButton.Click
-        Dim dialog As New ProfileManagerForm
+        Using dialog As New ProfileManagerForm
         If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' Clearing the items also clears the current selection, so a profile has to be chosen
             ' again after the manager closes.
@@ -76,6 +76,7 @@ Public Class ProxySettingsForm
             Next
 
         End If
+        End Using
     End Sub
 
     ''' <summary>
@@ -127,11 +128,15 @@ Public Class ProxySettingsForm
         Dim result As Boolean = True
         If Me.IsValidConfig Then
             Try
+                If Me._proxySettings Is Nothing Then
+                    Me._proxySettings = New HttpProxySettings
+                End If
                 ' For this kind the credential choice is neither read nor saved, and
-                ' WebRequest.DefaultWebProxy is left unchanged.
+                ' WebRequest.DefaultWebProxy is cleared.
                 If Me.DonotProxyRadioButton.Checked Then
                     Me._proxySettings.Kind = ProxyKind.DoNotUseProxy
                     ExcludeInformations()
+                    WebRequest.DefaultWebProxy = Nothing
                 ElseIf Me.IEProxySettingsRadioButton.Checked Then
                     Me._proxySettings.Kind = ProxyKind.UseBrowserSettings
                     ExcludeInformations()
