@@ -64,7 +64,8 @@ Partial Public Class TaskActivityForm
             m_TaskViewer = value
             ' The new viewer reports through the same status updater. Pages are rebuilt right away
             ' only if the form has already been activated.
-            CType(m_TaskViewer, IProcessStatusHost).[AddHandler](processStatusUpdater)
+            ExportManager = CType(m_TaskViewer, IProcessStatusHost)
+            ExportManager.[AddHandler](processStatusUpdater)
             If FirstActivation Then
                 UpdateCurrentPage()
                 Me.Refresh()
