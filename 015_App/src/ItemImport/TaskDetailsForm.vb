@@ -31,7 +31,7 @@ Public Class TaskDetailsForm
             ' Page links are pseudo-URLs named after each report entry. Each branch sets Cancel
             ' before doing anything else, so the report page stays loaded even if a later step
             ' throws.
-            If e.Url.AbsolutePath = "file:///ExportedItemsCount" OrElse e.Url.AbsolutePath = "file:///BackupToItemsCount" Then
+            If e.Url.AbsoluteUri = "file:///ExportedItemsCount" OrElse e.Url.AbsoluteUri = "file:///BackupToItemsCount" Then
                 e.Cancel = True
                 Dim viewExportedItemsUI As New PagedExportForm
                 ' Settings are reloaded from disk on every click, so each dialog reflects the
@@ -50,8 +50,9 @@ Public Class TaskDetailsForm
                 viewExportedItemsUI.ItemsToExportMode = True
                 viewExportedItemsUI.TaskType = settings.TaskType
                 viewExportedItemsUI.ShowDialog(Me)
+                viewExportedItemsUI.Dispose()
 
-            ElseIf e.Url.AbsolutePath = "file:///MetadataFile" OrElse e.Url.AbsolutePath = "file:///BackupToMetadataFile" Then
+            ElseIf e.Url.AbsoluteUri = "file:///MetadataFile" OrElse e.Url.AbsoluteUri = "file:///BackupToMetadataFile" Then
                 e.Cancel = True
                 Dim openFileData As New PagedExportForm
                 settings = Model.TaskSettings.LoadSettings(taskSettingName, taskModuleName, ConfigHelpers.AppDataPaths.SettingsDirectory())
@@ -62,7 +63,7 @@ Public Class TaskDetailsForm
                     System.Diagnostics.Process.Start(settings.Metadata.MetadataFileExportPath)
                 End If
 
-            ElseIf e.Url.AbsolutePath = "file:///BatchSheetViewItemsCount" OrElse e.Url.AbsolutePath = "file:///BatchSheetViewItemsCountforSQL" Then
+            ElseIf e.Url.AbsoluteUri = "file:///BatchSheetViewItemsCount" OrElse e.Url.AbsoluteUri = "file:///BatchSheetViewItemsCountforSQL" Then
                 e.Cancel = True
                 Dim viewBatchSheetdata As New PagedExportForm
                 settings = Model.TaskSettings.LoadSettings(taskSettingName, taskModuleName, ConfigHelpers.AppDataPaths.SettingsDirectory())
@@ -83,8 +84,9 @@ Public Class TaskDetailsForm
                 Else
                     MessageBox.Show(String.Format("Unable to find '{0}' file", settings.BatchOptions.BatchFileName), "Message", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
+                viewBatchSheetdata.Dispose()
 
-            ElseIf e.Url.AbsolutePath = "file:///OpenNactionExecutionLog" OrElse e.Url.AbsolutePath = "file:///OpenNactionExecutionLog1" Then
+            ElseIf e.Url.AbsoluteUri = "file:///OpenNactionExecutionLog" OrElse e.Url.AbsoluteUri = "file:///OpenNactionExecutionLog1" Then
                 e.Cancel = True
 
                 Using openExelog As New PreviewDialog(String.Empty)
