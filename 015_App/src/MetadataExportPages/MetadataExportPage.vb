@@ -21,7 +21,9 @@ Partial Public Class MetadataExportPage
         Me.mMetadataSettings = Me.mTaskSettings.Metadata
         InitializeComponent()
         ' Must run after InitializeComponent, which creates FieldDefinitionImageBox.
-        Me.FieldDefinitionImageBox.Image = New System.Drawing.Icon(System.Drawing.SystemIcons.Information, 16, 16).ToBitmap
+        Using infoIcon As New System.Drawing.Icon(System.Drawing.SystemIcons.Information, 16, 16)
+            Me.FieldDefinitionImageBox.Image = infoIcon.ToBitmap
+        End Using
     End Sub
 
     Public ReadOnly Property SupportsCancel() As Boolean Implements IWizardPage.SupportsCancel
@@ -111,6 +113,7 @@ Partial Public Class MetadataExportPage
             ElseIf mMetadataSettings.TagTimeStampMetadataFile Then
                 Me.TagTimestampMetadataRadioButton.Checked = True
             End If
+            Me.CreateLMFCCheckBox.Checked = Me.mMetadataSettings.LateMetadateFileCreation
             Me.lvCustomizeMetadata.Items.Clear()
             ' Each row starts with three cells: column name, type and default format.
             For Each mc As Pelvera.SPListX.Exporting.Model.MetadataFormats In Me.mTaskSettings.Metadata.MetadataCustomFormats
@@ -403,7 +406,7 @@ Partial Public Class MetadataExportPage
 
     Private Sub btEditMetadataFormat_Click(sender As System.Object, e As System.EventArgs) Handles btEditMetadataFormat.Click
         ' The dialog edits mTaskSettings itself; the list is rebuilt only when it returns OK.
-        Dim formattingSettings As AlternateHeadersDialog = New AlternateHeadersDialog(Me.mTaskSettings)
+        Using formattingSettings As AlternateHeadersDialog = New AlternateHeadersDialog(Me.mTaskSettings)
         If formattingSettings.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Me.lvCustomizeMetadata.Items.Clear()
             ' Unlike Load, alternate headers for columns without a custom format get no row here,
@@ -419,6 +422,7 @@ Partial Public Class MetadataExportPage
                 Me.lvCustomizeMetadata.Items.Add(lvmetitem)
             Next
         End If
+        End Using
     End Sub
 End Class
 End Namespace
