@@ -70,7 +70,7 @@ Public Class SingleSignOnCredentialsPage
 
 
     Dim _Password As String
-    Public ReadOnly Property Password() As Integer
+    Public ReadOnly Property Password() As String
         Get
             Return Me._Password
         End Get
@@ -213,6 +213,8 @@ Public Class SingleSignOnCredentialsPage
             End If
         Catch ex As Exception
             AppServices.GetLogger().WriteToLog(Pelvera.SPListX.SPListXSettings.TraceCategory, "Validate : ", ex.Message)
+            Me.ShowMessage(Me.ProfileList, ex.Message, MessageDisplay, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return False
         End Try
         Return True
     End Function
@@ -300,8 +302,9 @@ Public Class SingleSignOnCredentialsPage
     End Sub
 
     Private Sub ProfileManagerButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
-        Dim profileManager As New SharePointSearch.ProfileManagerForm
-        profileManager.ShowDialog(Me)
+        Using profileManager As New SharePointSearch.ProfileManagerForm
+            profileManager.ShowDialog(Me)
+        End Using
         ' Read after the dialog closes and before LoadProfileList, since clearing the items can
         ' reset the text.
         Dim currentSelectedProfile As String = ProfileList.Text
