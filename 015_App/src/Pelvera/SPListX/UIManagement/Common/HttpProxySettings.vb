@@ -119,7 +119,7 @@ Namespace Pelvera.SPListX.UIManagement.Common
                                 End Try
                             Next
                         Else
-                            ReturnProxy.BypassArrayList.Add(Nothing)
+                            ReturnProxy.BypassArrayList.Clear()
                         End If
                         ' This applies only to an explicit proxy. The browser proxy keeps its own
                         ' setting.
@@ -141,7 +141,7 @@ Namespace Pelvera.SPListX.UIManagement.Common
                 ' Any failure, including a malformed address, falls back to browser settings
                 ' without the chosen credentials.
                 ReturnProxy = WebProxy.GetDefaultProxy()
-                Global.Logging.ErrorLogger.GetLogWriter().WriteToLog("General", "ErrorHandled", ex.Message, "Failed to get the proxy settings with exception {0} and using default browser proxy settings.")
+                Global.Logging.ErrorLogger.GetLogWriter().WriteToLog("General", "ErrorHandled", "Failed to get the proxy settings with exception {0} and using default browser proxy settings.", ex.Message)
             End Try
             Return ReturnProxy
         End Function
