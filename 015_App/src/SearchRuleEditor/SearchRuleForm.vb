@@ -248,7 +248,7 @@ Partial Public Class SearchRuleForm
                 ValueText.Visible = False
                 ValueDate.Visible = True
                 PrepareLogicalCombobox(False, True)
-            ElseIf propertyName = SPBuiltInFields.ItemType Then
+            ElseIf propertyName = SPBuiltInFields.ItemType.ToLower Then
                 ValueDate.Visible = False
                 ValueText.Visible = True
                 PrepareLogicalCombobox(False, True)
@@ -417,7 +417,7 @@ Partial Public Class SearchRuleForm
                 End Select
                 ' With an operator not listed above, ClauseName stays Nothing.
                 If InternalName <> String.Empty Then
-                    ClauseName = String.Format(My.Resources.clauseClauseNameDisplayRule, SubQuery, InternalName)
+                    ClauseName = SubQuery & " " & InternalName
                 End If
             Else
                 ClauseText = String.Format(My.Resources.clauseClauseNameDisplayRule, SubQuery, CurrentPropInfo.ToString, OperatorComboBox.Text, StringHelpers.TextFormatter.CreateSearchQueryEQUALCondition(value))
@@ -818,6 +818,7 @@ Partial Public Class SearchRuleForm
                 ' CreateQueryInfo creates a SubRule only for user-defined properties, so rules on
                 ' the built-in system fields are appended unchecked.
                 If SearchRule.SubRules IsNot Nothing Then
+                    Check = False
                     For Each _MetadataProperty As ScopeModels.ScopeItem In mMetaList   'checking property is valid or avaiable or not from search form
                         ' The property is found by comparing its display name with MapTitle of the
                         ' server metadata, ignoring case.
