@@ -206,7 +206,7 @@ Public Class SettingsMigrator
             ' source path plus the string-table suffix, so a sibling folder whose name merely
             ' shares a prefix is not taken for a subfolder. Copying into a folder under the source
             ' would walk into its own output.
-            istargetsubdir = currentdirectory.FullName.StartsWith(sourcedirectory.FullName & StringTable.DecodeAt8050Len2())
+            istargetsubdir = currentdirectory.FullName.StartsWith(sourcedirectory.FullName & StringTable.DecodeAt8050Len2(), StringComparison.InvariantCultureIgnoreCase)
             Logging.ErrorLogger.GetInstance().WriteToLog(StringTable.LogCategory(), StringTable.LogSourceCopySettings(), StringTable.SourceFolderLogText(), sourcedirectory.FullName)
             Logging.ErrorLogger.GetInstance().WriteToLog(StringTable.LogCategory(), StringTable.LogSourceCopySettings(), StringTable.TargetFolderLogText(), currentdirectory.FullName)
             ' Copying is offered only when the folders differ (case-insensitive), the old path
