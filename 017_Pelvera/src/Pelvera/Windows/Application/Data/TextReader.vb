@@ -37,7 +37,7 @@ Public Class TextReader
         Try
             ' Trim also strips the carriage return that the readers below leave at the end of each
             ' record.
-            Dim currentline As String = line.Trim()
+            Dim currentline As String = line.Trim(" "c, ControlChars.Cr, ControlChars.Lf)
             Dim textDelimiterStarted As Boolean = False
             Dim fieldCompleted As Boolean = False
             Dim previousChar As Char = ChrW(0)
@@ -151,10 +151,13 @@ Public Class TextReader
                                     columnName = My.ErrorMessages.defaultNamePrefix & columnCount.ToString()
                                     columnCount += 1
                                 End If
-                                ' Only one suffix is tried. A third copy of the same name makes
-                                ' Columns.Add throw into the Catch.
+                                ' The suffix is repeated until the name is unique.
                                 If extractedTable.Columns.Contains(columnName) Then
-                                    extractedTable.Columns.Add(columnName + My.ErrorMessages.duplicateColumnNamingConventionContext)
+                                    Dim suffixedName As String = columnName + My.ErrorMessages.duplicateColumnNamingConventionContext
+                                    While extractedTable.Columns.Contains(suffixedName)
+                                        suffixedName = suffixedName + My.ErrorMessages.duplicateColumnNamingConventionContext
+                                    End While
+                                    extractedTable.Columns.Add(suffixedName)
                                 Else
                                     extractedTable.Columns.Add(columnName)
                                 End If
@@ -187,9 +190,9 @@ Public Class TextReader
                         notepadLine = notepadLine.Remove(0, noOfExtractedRows - 1)
                     End If
                 End While
-                ' A final line with no line break is added as a row without the
-                ' startIndex/endIndex check.
-                If fileReader.Length <> 0 AndAlso sr.Peek() = -1 Then
+                ' A final line with no line break is added as a row when it lies within
+                ' startIndex/endIndex.
+                If fileReader.Length <> 0 AndAlso sr.Peek() = -1 AndAlso currentLineCount >= startIndex AndAlso currentRowIndex <= endIndex Then
                     'last line extraction
                     'last line of file
                     Dim remainingFields = GetEntityValues(fileReader.ToString(), textDelimiter)
@@ -252,7 +255,11 @@ Public Class TextReader
                                         columnCount += 1
                                     End If
                                     If ExtractedMetadataTable.Columns.Contains(columnName) Then
-                                        ExtractedMetadataTable.Columns.Add(columnName + My.ErrorMessages.duplicateColumnNamingConventionContext)
+                                        Dim suffixedName As String = columnName + My.ErrorMessages.duplicateColumnNamingConventionContext
+                                        While ExtractedMetadataTable.Columns.Contains(suffixedName)
+                                            suffixedName = suffixedName + My.ErrorMessages.duplicateColumnNamingConventionContext
+                                        End While
+                                        ExtractedMetadataTable.Columns.Add(suffixedName)
                                     Else
                                         ExtractedMetadataTable.Columns.Add(columnName)
                                     End If
@@ -360,7 +367,7 @@ Public Class TextReader
                         notepadLine = notepadLine.Remove(0, noOfExtractedRows - 1)
                     End If
                 End While
-                If fileReader.Length <> 0 AndAlso sr.Peek() = -1 Then
+                If fileReader.Length <> 0 AndAlso sr.Peek() = -1 AndAlso currentLineCount <> 1 Then
                     'last line extraction
                     'last line of file
                     lines.Add(fileReader.ToString())
@@ -506,7 +513,7 @@ Public Class TextReader
                     notepadLine = notepadLine.Remove(0, noOfExtractedRows - 1)
                 End If
             End While
-            If fileReader.Length <> 0 AndAlso _reader.Peek() = -1 Then
+            If fileReader.Length <> 0 AndAlso _reader.Peek() = -1 AndAlso currentLineCount <> 1 Then
                 'last line of file
                 'last line extraction
                 lines.Add(fileReader.ToString())
@@ -559,7 +566,11 @@ Public Class TextReader
                                     columnCount += 1
                                 End If
                                 If ExtractedMetadataTable.Columns.Contains(columnName) Then
-                                    ExtractedMetadataTable.Columns.Add(columnName + My.ErrorMessages.duplicateColumnNamingConventionContext)
+                                    Dim suffixedName As String = columnName + My.ErrorMessages.duplicateColumnNamingConventionContext
+                                    While ExtractedMetadataTable.Columns.Contains(suffixedName)
+                                        suffixedName = suffixedName + My.ErrorMessages.duplicateColumnNamingConventionContext
+                                    End While
+                                    ExtractedMetadataTable.Columns.Add(suffixedName)
                                 Else
                                     ExtractedMetadataTable.Columns.Add(columnName)
                                 End If
@@ -580,6 +591,8 @@ Public Class TextReader
                     If notepadLine.Length = noOfExtractedRows Then
                         notepadLine = notepadLine.Remove(0, noOfExtractedRows - 1)
                     End If
+                Else
+                    Exit While
                 End If
 
             End While
