@@ -103,7 +103,7 @@ Namespace Pelvera.Windows.Application.Data
         Inherits XsltContextFunctionBase
 
         Public Sub New(ByVal name As String)
-            MyBase.New(name, 2, 2, New XPathResultType() {XPathResultType.[String], XPathResultType.[String]}, XPathResultType.Number)
+            MyBase.New(name, 2, 2, New XPathResultType() {XPathResultType.[String], XPathResultType.[String]}, XPathResultType.[Boolean])
         End Sub
 
         Public Overrides Function Invoke(ByVal xsltContext As XsltContext, ByVal args As Object(), ByVal docContext As XPathNavigator) As Object
