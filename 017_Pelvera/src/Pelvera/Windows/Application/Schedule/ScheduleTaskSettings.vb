@@ -683,12 +683,12 @@ Partial Public Class ScheduleTaskSettings : Implements IScheduleTaskSettings, IS
                         ' With the check suppressed, the runner path alone decides and Parameters
                         ' is ignored.
                         If SuppressTaskParameterCheck Then
-                            isExists = (sExecutingPath.ToUpper.Trim = ScheduleTaskRunnerAbsolutePath.ToUpper.Trim)
+                            isExists = (sExecutingPath.ToUpper.Trim = (My.msgs.DoubleQuote & ScheduleTaskRunnerAbsolutePath & My.msgs.DoubleQuote).ToUpper.Trim)
                             Exit For
                         End If
 
                         ' Compared with strTaskName as passed, without the added extension.
-                        If (sExecutingPath.ToUpper.Trim = ScheduleTaskRunnerAbsolutePath.ToUpper.Trim) AndAlso (sCommand.ToUpper.Trim = Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(strTaskName.ToUpper.Trim)) Then
+                        If (sExecutingPath.ToUpper.Trim = (My.msgs.DoubleQuote & ScheduleTaskRunnerAbsolutePath & My.msgs.DoubleQuote).ToUpper.Trim) AndAlso (sCommand.ToUpper.Trim = Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(strTaskName.ToUpper.Trim)) Then
                             isExists = True
                         Else
                             isExists = False
