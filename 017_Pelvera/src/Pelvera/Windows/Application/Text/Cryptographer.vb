@@ -23,6 +23,8 @@ Namespace Pelvera.Windows.Application.Text
       Dim cipherTextBytes As Byte() = memStream.ToArray()
       memStream.Close()
       cryptStream.Close()
+      encryptor.Dispose()
+      symmetricKey.Dispose()
       Dim cipherText As String = Convert.ToBase64String(cipherTextBytes)
       Return cipherText
     End Function
@@ -39,9 +41,16 @@ Namespace Pelvera.Windows.Application.Text
       Dim memStream As New MemoryStream(cipherTextBytes)
       Dim cryptStream As New CryptoStream(memStream, decryptor, CryptoStreamMode.Read)
       Dim plainTextBytes As Byte() = New Byte(cipherTextBytes.Length - 1) {}
-      Dim decryptedByteCount As Integer = cryptStream.Read(plainTextBytes, 0, plainTextBytes.Length)
+      Dim decryptedByteCount As Integer = 0
+      Dim bytesRead As Integer = cryptStream.Read(plainTextBytes, 0, plainTextBytes.Length)
+      Do While bytesRead > 0
+        decryptedByteCount += bytesRead
+        bytesRead = cryptStream.Read(plainTextBytes, decryptedByteCount, plainTextBytes.Length - decryptedByteCount)
+      Loop
       memStream.Close()
       cryptStream.Close()
+      decryptor.Dispose()
+      symmetricKey.Dispose()
       Dim plainText As String = Encoding.UTF8.GetString(plainTextBytes, 0, decryptedByteCount)
       Return plainText
     End Function
@@ -78,7 +87,12 @@ Namespace Pelvera.Windows.Application.Text
       Dim memStream As New MemoryStream(cipherTextBytes)
       Dim cryptStream As New CryptoStream(memStream, decryptor, CryptoStreamMode.Read)
       Dim plainTextBytes As Byte() = New Byte(cipherTextBytes.Length - 1) {}
-      Dim decryptedByteCount As Integer = cryptStream.Read(plainTextBytes, 0, plainTextBytes.Length)
+      Dim decryptedByteCount As Integer = 0
+      Dim bytesRead As Integer = cryptStream.Read(plainTextBytes, 0, plainTextBytes.Length)
+      Do While bytesRead > 0
+        decryptedByteCount += bytesRead
+        bytesRead = cryptStream.Read(plainTextBytes, decryptedByteCount, plainTextBytes.Length - decryptedByteCount)
+      Loop
       memStream.Close()
       cryptStream.Close()
       Dim plainText As String = Encoding.UTF8.GetString(plainTextBytes, 0, decryptedByteCount)
