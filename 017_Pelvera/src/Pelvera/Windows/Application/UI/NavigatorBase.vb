@@ -24,6 +24,8 @@ Public MustInherit Class NavigatorBase
     'Current ViewUC in either Wizard or Windows
     Protected CurrentView As FormView = Nothing
     Protected ContainerPanel As System.Windows.Forms.Panel
+    'True when the last ActivateView call logged an error
+    Private _activationFailed As Boolean = False
 
     ''' <summary>
     ''' Called once per view name, the first time that view is activated.
@@ -57,6 +59,7 @@ Public MustInherit Class NavigatorBase
     ''' <remarks></remarks>
     Private Sub ActivateView(ByVal viewName As String) Implements INavigator.ActivateView
 
+        _activationFailed = False
         'Prevent Flickering of Screen
         Try
             ' The redraw lock is always released in Finally, even when an error is logged. The
@@ -122,7 +125,8 @@ Public MustInherit Class NavigatorBase
 
             End If
         Catch ex As Exception
-            ' Errors are logged and not rethrown, so the caller gets no failure from this method.
+            ' Errors are logged and not rethrown; the failure is recorded in _activationFailed.
+            _activationFailed = True
             ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.LOG_SOURCE_WIZARD, My.Resources.LOG_ACTIVATEVIEW_PROCESS, viewName, ex.Message)
         Finally
             'Set back to default
@@ -327,6 +331,18 @@ Public MustInherit Class NavigatorBase
 
     End Sub
 
+    Private Function ActivateStep(ByVal viewName As String, ByVal stepChange As Integer) As Boolean
+        Dim previousViewName As String = CurrentView.ViewName
+        _currentStep = (_currentStep + stepChange)
+        ActivateView(viewName)
+        If Not _activationFailed Then
+            Return True
+        End If
+        _currentStep = (_currentStep - stepChange)
+        ActivateView(previousViewName)
+        Return False
+    End Function
+
 #End Region
 #Region "INavigator Implementation"
     ''' <summary>
@@ -480,9 +496,7 @@ Public MustInherit Class NavigatorBase
                     ' The step changes before ActivateView, so the ViewActivated event already
                     ' carries the new step number. When there is no next view, neither the step
                     ' nor the view changes.
-                    _currentStep = (_currentStep + 1)
-                    ActivateView(nextViewName)
-                    success = True
+                    success = ActivateStep(nextViewName, 1)
                 End If
             End If
 
@@ -504,9 +518,7 @@ Public MustInherit Class NavigatorBase
                 End If
                 nextViewName = GetViewName(CurrentView.ViewName, False)
                 If nextViewName <> String.Empty Then
-                    _currentStep = (_currentStep - 1)
-                    ActivateView(nextViewName)
-                    success = True
+                    success = ActivateStep(nextViewName, -1)
                 End If
             End If
 
