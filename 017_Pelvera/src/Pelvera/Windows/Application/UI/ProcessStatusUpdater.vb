@@ -38,14 +38,15 @@ Public Class ProcessStatusUpdater
             ' dedicated thread.
             statusDialog = New ProcessStatusDialog(eventSource, _supportsCancel, _threadUsage = ProcessStartThreadUsage.ReuseExistingThreadAlways)
             statusDialog.StartProcess(parent, processName, processStartInfo)
+        Catch ex As Exception
+            Throw
+        Finally
             ' After the dialog closes, the field is cleared. The setters below then do nothing,
             ' and IsCancelRequested returns False.
             If statusDialog IsNot Nothing Then
                 statusDialog.Dispose()
                 statusDialog = Nothing
             End If
-        Catch ex As Exception
-
         End Try
 
     End Sub
