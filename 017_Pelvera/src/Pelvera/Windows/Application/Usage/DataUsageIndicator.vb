@@ -31,6 +31,7 @@ Namespace Pelvera.Windows.Application.Usage
         Protected Overrides Sub OnResize(ByVal e As EventArgs)
             ' The fill width scales with the client width, so a resize has to repaint the whole
             ' control and not just a strip.
+            MyBase.OnResize(e)
             Invalidate()
         End Sub
 
@@ -45,7 +46,7 @@ Namespace Pelvera.Windows.Application.Usage
             Dim sb As New SolidBrush(BarColor)
             ' Fill fraction of the range. For example, min 0, max 100 and val 25 give 0.25, so a
             ' 200-pixel-wide control fills 50 pixels.
-            Dim percent As Single = CSng(val - min) / CSng(max - min)
+            Dim percent As Single = If(max > min, CSng(val - min) / CSng(max - min), 0.0F)
             Dim rect As Rectangle = ClientRectangle
             rect.Width = CInt(rect.Width * percent)
 
@@ -60,7 +61,6 @@ Namespace Pelvera.Windows.Application.Usage
             Draw3DBorder(g)
 
             sb.Dispose()
-            g.Dispose()
         End Sub
 
         ''' <summary>
@@ -73,9 +73,10 @@ Namespace Pelvera.Windows.Application.Usage
             Set(ByVal value As Double)
                 If value < 0 Then
                     min = 0
-                End If
-                If value > max Then
-                    min = value : min = value
+                ElseIf value > max Then
+                    max = value : min = value
+                Else
+                    min = value
                 End If
                 ' Keeps the value inside the range after the lower bound moves up.
                 If val < min Then
@@ -133,9 +134,9 @@ Namespace Pelvera.Windows.Application.Usage
                 ' Bar widths for the new and old values, so only the band between them is
                 ' repainted. For example, width 200, range 0..100, old value 25 and new value 40
                 ' give widths of 50 and 80.
-                Dim percent As Single = CSng(val - min) / CSng(max - min)
+                Dim percent As Single = If(max > min, CSng(val - min) / CSng(max - min), 0.0F)
                 newRect.Width = CInt(newRect.Width * percent)
-                percent = CSng(oldValue - min) / CSng(max - min)
+                percent = If(max > min, CSng(oldValue - min) / CSng(max - min), 0.0F)
                 oldRect.Width = CInt(oldRect.Width * percent)
 
                 Dim updateRect As New Rectangle
@@ -239,6 +240,8 @@ Namespace Pelvera.Windows.Application.Usage
             format.Alignment = StringAlignment.Center
 
             g.DrawString(My.Labels.DataLimitExceeded(), font, brush, New PointF(CSng(center), CSng(vcenter)), format)
+            brush.Dispose()
+            format.Dispose()
         End Sub
 
     End Class
