@@ -119,9 +119,10 @@ Namespace Pelvera.Windows.Application.Utility
                         ElseIf ShareFolderType = Network.ShareFolderType.SHARES_VISIBLE Or ShareFolderType = Network.ShareFolderType.SHARES_HIDDEN _
                             Or ShareFolderType = Network.ShareFolderType.SHARES_VISIBLE_HIDDEN Then
                             ' Type 0 is an ordinary disk share. The type does not tell visible
-                            ' shares from hidden ones, so SHARES_VISIBLE, SHARES_HIDDEN and
-                            ' SHARES_VISIBLE_HIDDEN produce the same list.
-                            If rShare.FShareType = 0 Then
+                            ' shares from hidden ones, so a trailing $ in the name marks a
+                            ' hidden share.
+                            If rShare.FShareType = 0 AndAlso (ShareFolderType = Network.ShareFolderType.SHARES_VISIBLE_HIDDEN _
+                                OrElse rShare.netname.EndsWith("$") = (ShareFolderType = Network.ShareFolderType.SHARES_HIDDEN)) Then
                                 SharesList.Add(rShare.netname)
                             End If
                             'Administration Share
@@ -331,8 +332,12 @@ Namespace Pelvera.Windows.Application.Utility
                             ' If conversion fails, this ACE adds nothing.
                             If ConvertSidToStringSid(SIDbytes, SIDPtr) Then
                                 Dim SIDString As String = Marshal.PtrToStringAuto(SIDPtr)
+                                LocalFree(SIDPtr)
+                                SIDPtr = IntPtr.Zero
                                 'this will retrieve the sid in string format.
                                 ConvertSidToStringSid(SIDbytes, SIDPtr)
+                                LocalFree(SIDPtr)
+                                SIDPtr = IntPtr.Zero
                                 'Converts the SID to Account.
                                 Dim sid As New System.Security.Principal.SecurityIdentifier(SIDString)
                                 Dim Type As String = "", UserName As String = ""
@@ -377,7 +382,7 @@ Namespace Pelvera.Windows.Application.Utility
                     Return My.Resources.EvvsLSNInvLev
                 ElseIf retVal = NET_API_STATUS.ERROR_INVALID_PARAMETER Then
                     Return My.Resources.EvvsLSNInvPar
-                ElseIf retVal = NET_API_STATUS.ERROR_INVALID_PARAMETER Then
+                ElseIf retVal = NET_API_STATUS.ERROR_INVALID_NAME Then
                     Return My.Resources.EvvsLSNInvClie
                 End If
             Catch ex As Exception
@@ -675,6 +680,10 @@ Namespace Pelvera.Windows.Application.Utility
    ByVal pSID() As [Byte], ByRef ptrSid As IntPtr) As Boolean
         End Function
 
+        <DllImport("kernel32.dll")> _
+        Private Shared Function LocalFree(ByVal hMem As IntPtr) As IntPtr
+        End Function
+
         <DllImport("advapi32.dll", CharSet:=CharSet.Unicode, SetLastError:=True)> _
         Private Shared Function LookupAccountSid(ByVal systemName As String, ByVal psid() As [Byte], ByVal accountName As String, ByRef cbAccount As Integer, ByVal domainName As String, ByRef cbDomainName As Integer, ByRef use As Integer) As Boolean
         End Function
@@ -827,13 +836,15 @@ Namespace Pelvera.Windows.Application.Utility
             Dim iCount As Integer
             Dim RetVal As Integer
             Dim pBuffer As IntPtr
+            Dim pDomain As IntPtr = IntPtr.Zero
             ptrServerInfo = IntPtr.Zero
             Try
                 pBuffer = IntPtr.Zero
 
                 ' A Nothing DomainName gives a zero pointer, which makes NetServerEnum use the
                 ' primary domain.
-                RetVal = NetServerEnum(LevSec, iBuffer, pBuffer, iReturnEntries, iCount, iTotalEntries, ServerType, System.Runtime.InteropServices.Marshal.StringToHGlobalAuto(DomainName), IntPtr.Zero)
+                pDomain = System.Runtime.InteropServices.Marshal.StringToHGlobalAuto(DomainName)
+                RetVal = NetServerEnum(LevSec, iBuffer, pBuffer, iReturnEntries, iCount, iTotalEntries, ServerType, pDomain, IntPtr.Zero)
                 If RetVal = 0 OrElse RetVal = ERROR_MORE_DATA Then
 
                     Try
@@ -860,6 +871,7 @@ Namespace Pelvera.Windows.Application.Utility
                 If Not pBuffer = IntPtr.Zero Then
                     NetApiBufferFree(pBuffer.ToInt32())
                 End If
+                System.Runtime.InteropServices.Marshal.FreeHGlobal(pDomain)
             End Try
             ' The raw API code is returned. 234 means a partial list was still added to
             ' ServersList.
@@ -1079,7 +1091,7 @@ Namespace Pelvera.Windows.Application.Utility
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.EvvCLID, My.Resources.EvvF7w, domainName, ex.Message)
             Finally
-                NetApiBufferFree(DCINFO)
+                NetApiBufferFree(DCINFO.ToInt32())
             End Try
             ' An empty string means no controller name was found.
             Return dcName
