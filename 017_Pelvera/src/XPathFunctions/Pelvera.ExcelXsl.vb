@@ -112,10 +112,10 @@ Namespace XPathFunctions
                 Dim array As Object() = New Object(MyBase._maxArgs - 1) {}
                 array(0) = XsltFunctionBase.ConvertArgToString(args(0))
                 array(1) = XsltFunctionBase.ConvertArgToString(args(1))
-                ' The optional third and fourth arguments default to a single space when the
+                ' The optional third and fourth arguments default to an empty string when the
                 ' stylesheet omits them.
-                array(2) = If(args.Length > 2, XsltFunctionBase.ConvertArgToString(args(2)), " ")
-                array(3) = If(args.Length > 3, XsltFunctionBase.ConvertArgToString(args(3)), " ")
+                array(2) = If(args.Length > 2, XsltFunctionBase.ConvertArgToString(args(2)), String.Empty)
+                array(3) = If(args.Length > 3, XsltFunctionBase.ConvertArgToString(args(3)), String.Empty)
                 Return MyBase._cachedMethodInfo.Invoke(Nothing, array)
             End If
             Return Nothing
@@ -126,7 +126,7 @@ Namespace XPathFunctions
         Inherits XsltFunctionBase
 
         Public Sub New(ByVal name As String)
-            MyBase.New(name, 2, 2, New XPathResultType() {XPathResultType.String, XPathResultType.String}, XPathResultType.Number)
+            MyBase.New(name, 2, 2, New XPathResultType() {XPathResultType.String, XPathResultType.String}, XPathResultType.Boolean)
         End Sub
 
         Public Overrides Function Invoke(ByVal xsltContext As XsltContext, ByVal args As Object(), ByVal docContext As XPathNavigator) As Object
