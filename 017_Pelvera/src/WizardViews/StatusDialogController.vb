@@ -45,6 +45,7 @@ Namespace WizardViews
                     _statusDialog = Nothing
                 End If
             Catch ex As Exception
+                Throw
             End Try
         End Sub
 
