@@ -274,7 +274,9 @@ Namespace WizardViews
                 If data IsNot Nothing Then
                     ' The key uses each control's Name. For the label that is "lblStatus" from the
                     ' designer, not the field name StatusLabel.
-                    Me.StatusLabel.Text = data.GetString(Me.Name & stackTrackSeparator & Me.StatusLabel.Name)
+                    If lastStatus Is Nothing Then
+                        Me.StatusLabel.Text = data.GetString(Me.Name & stackTrackSeparator & Me.StatusLabel.Name)
+                    End If
                     Me.cmdCancel.Text = data.GetString(Me.Name & stackTrackSeparator & Me.cmdCancel.Name)
                 End If
             Catch ex As Exception
@@ -284,8 +286,8 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>
-        ''' This reloads the label text from resources on each of these events, replacing any status
-        ''' text shown at that moment.
+        ''' This reloads the dialog text from resources on each of these events. The label keeps any
+        ''' status text already shown.
         ''' </summary>
         Private Sub translateComponentText(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged, _
                 Me.TextChanged, Me.EnabledChanged, Me.Click
