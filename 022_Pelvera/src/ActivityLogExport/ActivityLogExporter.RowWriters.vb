@@ -442,7 +442,12 @@ Partial Public Class ActivityLogExporter
         Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
             If Not _disposed Then
                 If disposing Then
-                    ' _connection is closed by OnEndPage, not here.
+                    ' _connection is normally closed by OnEndPage; one still open is closed here.
+                    If Not _connection Is Nothing Then
+                        If _connection.State <> ConnectionState.Closed Then _connection.Close()
+                        _connection.Dispose()
+                        _connection = Nothing
+                    End If
                     If Not _dataConnection Is Nothing Then
                         If _dataConnection.State <> ConnectionState.Closed Then _dataConnection.Close()
                         _dataConnection.Dispose()
