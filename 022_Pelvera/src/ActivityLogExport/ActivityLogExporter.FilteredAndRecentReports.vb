@@ -118,9 +118,9 @@ Namespace ActivityLogExport
                                     'ACTIVITY LOG DATA UPDATION
                                     UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(iterator / cb * 100))
                                     If UpdateHost.IsCancelRequested Then
-                                        ' Cancelling leaves only this page's row loop. Whether
-                                        ' another page starts depends on the Do condition.
-                                        Exit While
+                                        ' Cancelling leaves both the row loop and the page loop;
+                                        ' the Finally still ends the current page.
+                                        Exit Do
                                     End If
                                 End While
                                 '**********LOOP END************************************
@@ -263,7 +263,7 @@ Namespace ActivityLogExport
                                 ' Per-page percentage, for example 10 of 40 rows gives 25.
                                 UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(iterator / cb * 100))
                                 If UpdateHost.IsCancelRequested Then
-                                    Exit While
+                                    Exit Do
                                 End If
                             End While
                             '**********LOOP END**************************************************************
