@@ -412,6 +412,7 @@ Namespace ActivityLogExport
                     ' The dialog owner is read by late binding from the help view, through the
                     ' property named in the resources.
                     LookupView.ShowDialog(CallByName(HelpContentHost.View, ResourceStrings.ViewOwnerProperty, CallType.Get))
+                    LookupView.Dispose()
                 ElseIf e.Url.AbsolutePath = ResourceStrings.SkippedItemsPath OrElse e.Url.AbsolutePath = ResourceStrings.SkippedItemsAlternatePath Then
                     e.Cancel = True
                     Dim LookupView As New DataPreviewDialog
@@ -424,6 +425,7 @@ Namespace ActivityLogExport
                     LookupView.UpdateItemsMode = True
                     LookupView.IsUpdateMode = False
                     LookupView.ShowDialog(CallByName(HelpContentHost.View, ResourceStrings.ViewOwnerProperty, CallType.Get))
+                    LookupView.Dispose()
                 ElseIf e.Url.AbsolutePath = ResourceStrings.MetadataPath OrElse e.Url.AbsolutePath = ResourceStrings.MetadataAlternatePath Then
                     e.Cancel = True
                     Dim MetadataView As New DataPreviewDialog
@@ -442,6 +444,7 @@ Namespace ActivityLogExport
                     Else
                         MessageBox.Show(String.Format(ResourceStrings.FileNotFoundFormat, TaskSettingsFile.Lookup.MetadataFile), ResourceStrings.MetadataCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
+                    MetadataView.Dispose()
                 ElseIf e.Url.AbsolutePath = ResourceStrings.BatchPath OrElse e.Url.AbsolutePath = ResourceStrings.BatchAlternatePath Then
                     e.Cancel = True
                     Dim BatchView As New DataPreviewDialog
@@ -460,6 +463,7 @@ Namespace ActivityLogExport
                     Else
                         MessageBox.Show(String.Format(ResourceStrings.FileNotFoundFormat, TaskSettingsFile.BatchOptions.BatchFileName), ResourceStrings.BatchCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
+                    BatchView.Dispose()
                 ElseIf e.Url.AbsolutePath = ResourceStrings.InfoPath Then
                     e.Cancel = True
                     ' InfoDialog.Initialize is called before each new info dialog is created.
@@ -479,6 +483,8 @@ Namespace ActivityLogExport
             End Try
         End Sub
 
+        Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
         ''' <summary>
         ''' Create a small information icon
         ''' </summary>
@@ -489,12 +495,15 @@ Namespace ActivityLogExport
             ' interpolation for the scaling.
             Dim iconSizeOfBitMap As Size = SystemInformation.SmallIconSize
             Dim NewBitmap As New Bitmap(iconSizeOfBitMap.Width, iconSizeOfBitMap.Height)
-            Using bitmapGraphics As Graphics = Graphics.FromImage(NewBitmap)
+            Using bitmapGraphics As Graphics = Graphics.FromImage(NewBitmap), InfoBitmap As Bitmap = SystemIcons.Information.ToBitmap()
                 bitmapGraphics.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
-                bitmapGraphics.DrawImage(SystemIcons.Information.ToBitmap(), New Rectangle(Point.Empty, iconSizeOfBitMap))
+                bitmapGraphics.DrawImage(InfoBitmap, New Rectangle(Point.Empty, iconSizeOfBitMap))
             End Using
             ' Icon.FromHandle does not take ownership of the handle created by GetHicon.
-            Dim GetIcon As Icon = Icon.FromHandle(NewBitmap.GetHicon())
+            Dim IconHandle As IntPtr = NewBitmap.GetHicon()
+            Dim GetIcon As Icon = CType(Icon.FromHandle(IconHandle).Clone(), Icon)
+            DestroyIcon(IconHandle)
+            NewBitmap.Dispose()
             Return GetIcon
         End Function
 
