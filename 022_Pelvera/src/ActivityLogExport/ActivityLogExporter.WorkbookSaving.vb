@@ -48,20 +48,32 @@ Namespace ActivityLogExport
                 ' Each writer gets the same connection string and is disposed before the next one
                 ' is created.
                 Dim objExportedData As New ActivityLogWriter(Me, conString.ToString())
-                RunExport(objExportedData)
-                objExportedData.Dispose()
+                Try
+                    RunExport(objExportedData)
+                Finally
+                    objExportedData.Dispose()
+                End Try
 
                 Dim objLisData As New PagedNamedTableWriter(Me, conString.ToString())
-                FillFilteredReport(objLisData, True, True)
-                objLisData.Dispose()
+                Try
+                    FillFilteredReport(objLisData, True, True)
+                Finally
+                    objLisData.Dispose()
+                End Try
 
                 Dim objActivityData As New PagedNamedTableWriter(Me, conString.ToString(), ResourceStrings.PName1())
-                FillRecentReport(objActivityData)
-                objActivityData.Dispose()
+                Try
+                    FillRecentReport(objActivityData)
+                Finally
+                    objActivityData.Dispose()
+                End Try
 
                 Dim obExprtFile As New PagedReportWriter(Me, conString.ToString())
-                WriteDataRows(obExprtFile, True, True, True, True)
-                obExprtFile.Dispose()
+                Try
+                    WriteDataRows(obExprtFile, True, True, True, True)
+                Finally
+                    obExprtFile.Dispose()
+                End Try
 
                 ' 100 is reported only when every writer has finished without an exception.
                 UpdateHost.OnProcessStatusUpdate(ResourceStrings.UpdateProfile(), 100)
@@ -153,6 +165,7 @@ Namespace ActivityLogExport
                     End If
                 Catch ex As Exception
                     Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.constFolder_VAUCM(), ResourceStrings.constMessage_GetActivityData(), ex.Message)
+                    EnsureSummaryColumns(objExportDataSet)
                     objExportDataSet.Rows.Add(ex.Message)
 
                 End Try
@@ -236,8 +249,7 @@ Namespace ActivityLogExport
 
                             Try
                                 UpdateHost.OnProcessStatusUpdate(ResourceStrings.msgCollectTasks(), 0)
-                                objExportDataSet.Columns.Add(ResourceStrings.msgState())
-                                objExportDataSet.Columns.Add(ResourceStrings.msgTasks())
+                                EnsureSummaryColumns(objExportDataSet)
                             Finally
                             End Try
                             Dim newRowBlank As DataRow = objExportDataSet.NewRow()
@@ -344,10 +356,12 @@ Namespace ActivityLogExport
                         Else
                             ' The history log gave no libraries, so the sheet holds only the
                             ' no-tasks row.
+                            EnsureSummaryColumns(objExportDataSet)
                             objExportDataSet.Rows.Add(ResourceStrings.msgNoTasksAvailable())
                         End If
                     End If
                 Else
+                    EnsureSummaryColumns(objExportDataSet)
                     objExportDataSet.Rows.Add(ResourceStrings.msgNoTasksAvailable())
                 End If
                 UpdateHost.OnProcessStatusUpdate(ResourceStrings.msgReJobLogData(), 100)
@@ -364,6 +378,13 @@ Namespace ActivityLogExport
                     objExportDataSet = Nothing
                 End If
             End Try
+        End Sub
+
+        Private Sub EnsureSummaryColumns(ByVal objTable As DataTable)
+            If objTable.Columns.Count = 0 Then
+                objTable.Columns.Add(ResourceStrings.msgState())
+                objTable.Columns.Add(ResourceStrings.msgTasks())
+            End If
         End Sub
 
 #End Region
