@@ -131,15 +131,19 @@ Partial Public Class ActivityLogExporter
             If (RecordsCount >= 65535) Then
                 IntRecordsCount = 65535
                 RecordsCount = RecordsCount - 65535
-                ' This write runs before the pass reads its rows, so it writes what the table
-                ' holds from earlier passes. Clearing afterwards also removes the header row added
-                ' above.
-                OpenXmlManager.Write(eachXMLFile, WorksheetName, actdtb)
-                actdtb.Rows.Clear()
+                ' This write runs before the pass reads its rows, so it writes the chunk read by
+                ' the previous pass. The header row is put back after the table is cleared.
+                If fetchrecord > 0 Then
+                    WriteActivitySheet(eachXMLFile, WorksheetName, actdtb)
+                End If
                 fetchrecord = fetchrecord + 1
             Else
                 IntRecordsCount = CInt(RecordsCount)
                 RecordsCount = 0
+                If fetchrecord > 0 Then
+                    WriteActivitySheet(eachXMLFile, WorksheetName, actdtb)
+                    fetchrecord = fetchrecord + 1
+                End If
             End If
             ' The suffix is empty only while fetchrecord is 0, which means no pass has started
             ' with 65,535 or more records remaining.
@@ -306,12 +310,17 @@ Partial Public Class ActivityLogExporter
             If (RecordsCount >= 65535) Then
                 IntRecordsCount = 65535
                 RecordsCount = RecordsCount - 65535
-                OpenXmlManager.Write(eachXMLFile, WorksheetName, actdtb)
-                actdtb.Rows.Clear()
+                If fetchrecord > 0 Then
+                    WriteActivitySheet(eachXMLFile, WorksheetName, actdtb)
+                End If
                 fetchrecord = fetchrecord + 1
             Else
                 IntRecordsCount = CInt(RecordsCount)
                 RecordsCount = 0
+                If fetchrecord > 0 Then
+                    WriteActivitySheet(eachXMLFile, WorksheetName, actdtb)
+                    fetchrecord = fetchrecord + 1
+                End If
             End If
             WorksheetName = CStr(ResourceStrings.cra() & IIf(fetchrecord = 0, "", fetchrecord))
             UpdateHost.MarqueeStyle = True
@@ -381,6 +390,13 @@ Partial Public Class ActivityLogExporter
             ActivityConn = Nothing
         End If
     End Try
+    End Sub
+
+    Private Sub WriteActivitySheet(ByVal eachXMLFile As String, ByVal WorksheetName As String, ByVal actdtb As DataTable)
+        Dim headerValues As Object() = actdtb.Rows(0).ItemArray
+        OpenXmlManager.Write(eachXMLFile, WorksheetName, actdtb)
+        actdtb.Rows.Clear()
+        actdtb.Rows.Add(headerValues)
     End Sub
 
 End Class
