@@ -18,6 +18,7 @@ Partial Public Class ActivityLogExporter
     ''' </summary>
     Private Sub ExportRecords(ByVal strFilePath As String, Optional ByVal bLibrary As Boolean = True, Optional ByVal bSetting As Boolean = True, Optional ByVal bView As Boolean = True, Optional ByVal bUser As Boolean = True)
         Dim reader As OleDbDataReader = Nothing
+        Dim oleDBConnection As OleDbConnection = Nothing
         Dim command As OleDbCommand = Nothing
         Dim commandActivity As OleDbCommand = Nothing
         Dim activitycount As Int64 = 0
@@ -44,7 +45,7 @@ Partial Public Class ActivityLogExporter
             ' yields. Any failure in this block is logged and leaves isErrorDataAvailable False,
             ' so the page loop is skipped and only the heading row is written.
             Dim sb1 As New StringBuilder(AppUtilities.ConnectionStrings.Decrypt(ActivityLogPath & ResourceStrings.ActivityLogFileName, strActivityKey1))
-            Dim oleDBConnection As New OleDbConnection(sb1.ToString)
+            oleDBConnection = New OleDbConnection(sb1.ToString)
             oleDBConnection.Open()
             activitycount = 0
             commandActivity = New OleDbCommand
@@ -150,19 +151,16 @@ Partial Public Class ActivityLogExporter
             drError(ResourceStrings.DetailsColumn) = ResourceStrings.DetailsColumn
 
             dtActivityError.Rows.Add(drError)
+            Dim headingValues As Object() = drError.ItemArray
 
             ' Splits the total into pages of at most 65535 rows. A count of 140000 gives pages of
-            ' 65535, 65535 and 8930. When a full page remains, the rows gathered so far are first
-            ' written under the current strSheetName and cleared. The last short page is left for
-            ' the write after the loop.
+            ' 65535, 65535 and 8930. After each page, while rows remain, that page is written under
+            ' its strSheetName and cleared to the heading row. The last page is left for the write after the loop.
             Do While (activitycount > 0 And isErrorDataAvailable)
 
                 If activitycount >= 65535 Then
                     iStart = 65535
                     activitycount = CType(activitycount - 65535, Int64)
-                    OpenXmlManager.Write(strFilePath, strSheetName, dtActivityError)
-                    dtActivityError.Rows.Clear()
-                    icountt += 1
                 Else
 
                     iStart = CType(activitycount, Int32)
@@ -191,9 +189,8 @@ Partial Public Class ActivityLogExporter
                             drActivity(ResourceStrings.ErrorTitleColumn) = IIf(reader(ResourceStrings.ErrorTitleField) Is DBNull.Value, "", reader(ResourceStrings.ErrorTitleField))
                             drActivity(ResourceStrings.MessageColumn) = IIf(reader(ResourceStrings.MessageColumn) Is DBNull.Value, "", reader(ResourceStrings.MessageColumn))
                             drActivity(ResourceStrings.UserColumn) = IIf(reader(ResourceStrings.UserColumn) Is DBNull.Value, "", reader(ResourceStrings.UserColumn))
-                            ' The reader's date only decides between Nothing and _startDate, and
-                            ' _startDate is what gets stored.
-                            drActivity(ResourceStrings.CreatedDateColumn) = IIf(reader(ResourceStrings.CreatedDateColumn) Is DBNull.Value, Nothing, _startDate)
+                            ' A null created date is stored as Nothing, otherwise the row's own date.
+                            drActivity(ResourceStrings.CreatedDateColumn) = IIf(reader(ResourceStrings.CreatedDateColumn) Is DBNull.Value, Nothing, reader(ResourceStrings.CreatedDateColumn))
                             drActivity(ResourceStrings.DetailsColumn) = IIf(reader(ResourceStrings.DetailsColumn) Is DBNull.Value, "", reader(ResourceStrings.DetailsColumn))
                             dtActivityError.Rows.Add(drActivity)
                             iCurrent += 1
@@ -220,14 +217,30 @@ Partial Public Class ActivityLogExporter
                     MessageBox.Show(DirectCast(UpdateHost.UpdaterUI, System.Windows.Forms.IWin32Window), ex.Message, CStr(0), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                 End Try
+                If activitycount > 0 And isErrorDataAvailable Then
+                    OpenXmlManager.Write(strFilePath, strSheetName, dtActivityError)
+                    dtActivityError.Rows.Clear()
+                    dtActivityError.Rows.Add(headingValues)
+                    icountt += 1
+                End If
             Loop
 
-            ' This final write always targets LogSheetName, whatever strSheetName holds.
-            OpenXmlManager.Write(strFilePath, ResourceStrings.LogSheetName, dtActivityError)
+            ' This final write targets LogSheetName when the log fits one page, else the last page's strSheetName.
+            OpenXmlManager.Write(strFilePath, CStr(IIf(icountt = 0, ResourceStrings.LogSheetName, strSheetName)), dtActivityError)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.SaveLogCategory, ResourceStrings.SaveLogLevel, ResourceStrings.FileSaveError, ex.Message)
+            MessageBox.Show(DirectCast(UpdateHost.UpdaterUI, System.Windows.Forms.IWin32Window), ex.Message, ResourceStrings.FileSaveError, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         Finally
+            If Not reader Is Nothing Then
+                reader.Close()
+                reader = Nothing
+            End If
+            If Not oleDBConnection Is Nothing Then
+                If oleDBConnection.State <> ConnectionState.Closed Then oleDBConnection.Close()
+                oleDBConnection.Dispose()
+                oleDBConnection = Nothing
+            End If
             If Not dtActivityError Is Nothing Then
                 dtActivityError.Dispose()
                 dtActivityError = Nothing
