@@ -152,9 +152,10 @@ Namespace ActivityLogExport
                     End If
 
                 Catch ex As Exception
-                    ' Exceptions are logged and not rethrown. The return value is then whatever
-                    ' quoteTop held, which is Nothing if the failure came before it was composed.
+                    ' Exceptions are logged and not rethrown. The return value is then an empty
+                    ' string, the same as a failed page.
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.GetMessageCategory(), FormulaStrings.GetPageId(), ex.Message)
+                    quoteTop = ""
                 End Try
 
                 Return quoteTop
