@@ -66,7 +66,7 @@ Public Class SiteActivityService
         End If
 
         If Not loggedIn Then
-            _siteActivities(siteUrl.ToLower()) = New FederatedSiteActivity() With
+            _siteActivities(If(siteUrl, String.Empty).ToLower()) = New FederatedSiteActivity() With
             {
                 .IsActive = SiteStatus.Inactive,
                 .VerifiedTimeUtc = DateTime.UtcNow
@@ -104,7 +104,7 @@ Public Class SiteActivityService
         End If
 
         If Not loggedIn Then
-            _siteActivities(siteUrl.ToLower()) = New FederatedSiteActivity() With
+            _siteActivities(If(siteUrl, String.Empty).ToLower()) = New FederatedSiteActivity() With
             {
                 .IsActive = SiteStatus.Inactive,
                 .VerifiedTimeUtc = DateTime.UtcNow,
