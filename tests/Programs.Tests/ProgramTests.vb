@@ -96,4 +96,12 @@ Public Class ProgramTests
         Assert.Equal(Date.MinValue, unknown.VerifiedTimeUtc)
     End Sub
 
+    <Fact>
+    Public Sub SiteActivityServiceAnswersFalseForASiteWithoutUrl()
+        Dim service As New SiteActivityService()
+        Assert.False(service.IsActive(Nothing))
+        Assert.False(service.IsAlive(Nothing, "http://127.0.0.1:8181/login"))
+        Assert.Equal(SiteStatus.Inactive, service.GetAllSiteActivities()(String.Empty).IsActive)
+    End Sub
+
 End Class
