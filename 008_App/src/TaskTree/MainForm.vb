@@ -223,6 +223,7 @@ Namespace TaskTree
             mElapsedTime = ""
             mRemarks = ""
             mActivityLogPath = ""
+            mSourceDomainUserName = ""
             mUnread = True
             mUnlock = False
             ' Callers such as SelectHistoryRow check the upper bound first. The fields are reset
@@ -317,6 +318,7 @@ Namespace TaskTree
             ' The viewer is modal and owned by this form, so it stays on top and blocks the main
             ' window until closed.
             activityLogViewerDialog.ShowDialog(Me)
+            activityLogViewerDialog.Dispose()
         End Sub
 
 #End Region
