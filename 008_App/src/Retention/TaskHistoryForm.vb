@@ -140,13 +140,15 @@ Partial Public Class TaskHistoryForm
     End Property
 
     ''' <summary>
-    ''' Start, end, remarks, log path, unread and unlock are reset to defaults so a row without task
-    ''' data yields empty details.
+    ''' Start, end, elapsed, remarks, source user, log path, unread and unlock are reset to defaults so
+    ''' a row without task data yields empty details.
     ''' </summary>
     Private Sub LoadCurrentTaskDetails()
         mStartTime = ""
         mEndTime = ""
+        mElapsedTime = ""
         mRemarks = ""
+        mSourceDomainUserName = ""
         mActivityLogPath = ""
         mUnread = True
         mUnlock = False
@@ -258,6 +260,7 @@ Partial Public Class TaskHistoryForm
     Public Sub LoadActivityLogViewerDialog(ByVal controller As IActionHandler, ByVal viewer As IActivityLogViewer) Implements IMainFormActions.LoadActivityLogViewerDialog
         Dim viewerDialog As New ActivityLogViewerForm(controller, viewer)
         viewerDialog.ShowDialog(Me)
+        viewerDialog.Dispose()
     End Sub
 
     Public ReadOnly Property HasLoadedTasks As Boolean
