@@ -441,7 +441,7 @@ Partial Public Class MainForm
                             Dim itemName As String
                             Dim itemColor As System.Drawing.Color = Nothing
                             ' A missing attribute or an unparseable color throws here. The catch
-                            ' logs it, entries already added stay, and the default entry is not
+                            ' logs it, entries already added stay, and the default entry is still
                             ' reselected.
                             itemName = node.Attributes(StringTable.NameAttribute).Value
                             Dim converter As New ColorConverter()
@@ -454,6 +454,9 @@ Partial Public Class MainForm
                 End Using
             End If
 
+        Catch ex As Exception
+            ErrorLogHost.Instance().WriteToLog(StringTable.LogSource, StringTable.LoadColorOptionsError, ex.Message)
+        Finally
             For Each item As Object In Me.ColorComboBox.Items
                 Dim itemOption As ColorOption = item
                 If itemOption.Caption = StringTable.DefaultColorName Then
@@ -464,8 +467,6 @@ Partial Public Class MainForm
 
             Me.loadingColors = True
 
-        Catch ex As Exception
-            ErrorLogHost.Instance().WriteToLog(StringTable.LogSource, StringTable.LoadColorOptionsError, ex.Message)
         End Try
     End Sub
 
