@@ -50,10 +50,10 @@ Namespace Forms
                 Dim templateFileWriter = New System.Xml.Serialization.XmlSerializer(GetType(TemplateManager))
                 ' This StreamWriter constructor overwrites an existing template file instead of
                 ' appending to it.
-                Dim profileFile As New StreamWriter(AppEnvironment.ApplicationResourcesPath() & StringTable.TemplateFileName())
-                templateFileWriter.Serialize(profileFile, oTemplateMgr)
-                profileFile.Flush()
-                profileFile.Close()
+                Using profileFile As New StreamWriter(AppEnvironment.ApplicationResourcesPath() & StringTable.TemplateFileName())
+                    templateFileWriter.Serialize(profileFile, oTemplateMgr)
+                    profileFile.Flush()
+                End Using
             Catch exc As Exception
                 ErrorLogHost.GetLogger().WriteToLog(StringTable.TemplateLogSource(), StringTable.CreateTemplatesMethod(), New Object() {StringTable.ErrorMessageLabel(), exc.Message})
             End Try
