@@ -343,21 +343,24 @@ Partial Public Class MainForm
   End Sub
 
   Private Sub OnOptionsDialogClick(ByVal sender As Object, ByVal e As System.EventArgs)
-    Dim FolderSetings As New OptionsDialog
+    Using FolderSetings As New OptionsDialog
 
-    FolderSetings.ShowDialog(Me)
+      FolderSetings.ShowDialog(Me)
+    End Using
   End Sub
 
   Private Sub OnSecondDialogClick(ByVal sender As Object, ByVal e As System.EventArgs)
-    Dim secondDialog As New SecondDialog
+    Using secondDialog As New SecondDialog
 
-    secondDialog.ShowDialog(Me)
+      secondDialog.ShowDialog(Me)
+    End Using
   End Sub
 
   Private Sub OnThirdDialogClick(ByVal sender As Object, ByVal e As System.EventArgs)
-    Dim thirdDialog As New ThirdDialog
+    Using thirdDialog As New ThirdDialog
 
-    thirdDialog.ShowDialog(Me)
+      thirdDialog.ShowDialog(Me)
+    End Using
   End Sub
 
   Private Sub OnActionElevenClick(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -564,6 +567,9 @@ Partial Public Class MainForm
                 thatOption.ImageScaling = ToolStripItemImageScaling.None
                 taskContextMenu.Items.Add(thatOption)
               Next
+              If TaskTreeGridView.SelectedRows(TaskTreeGridView.SelectedRows.Count - 1).ContextMenuStrip IsNot Nothing Then
+                TaskTreeGridView.SelectedRows(TaskTreeGridView.SelectedRows.Count - 1).ContextMenuStrip.Dispose()
+              End If
               TaskTreeGridView.SelectedRows(TaskTreeGridView.SelectedRows.Count - 1).ContextMenuStrip = taskContextMenu
               taskContextMenu.Show(System.Windows.Forms.Cursor.Position)
 
