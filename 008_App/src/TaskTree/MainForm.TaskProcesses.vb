@@ -333,8 +333,9 @@ Namespace TaskTree
         End Sub
 
         Private Sub ShowAboutDialog(ByVal sender As Object, ByVal e As EventArgs)
-            Dim aboutForm As App.Dialogs.LicenseInfoForm = New App.Dialogs.LicenseInfoForm()
-            aboutForm.ShowDialog()
+            Using aboutForm As App.Dialogs.LicenseInfoForm = New App.Dialogs.LicenseInfoForm()
+                aboutForm.ShowDialog()
+            End Using
         End Sub
 
         Private Sub ShowSettingsDialog(ByVal sender As Object, ByVal e As EventArgs)
