@@ -335,8 +335,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ShowOptionsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim frmOptions As New OptionsForm
-        frmOptions.ShowDialog()
+        Using frmOptions As New OptionsForm
+            frmOptions.ShowDialog()
+        End Using
     End Sub
 
     Private Sub ShowReportDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
