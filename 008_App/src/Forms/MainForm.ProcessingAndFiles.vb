@@ -374,7 +374,9 @@ Partial Public Class MainForm
                 rect.Width = 15
                 ' For example, an 18-pixel item gets a 15x13 swatch with a 2-pixel inset.
                 rect.Height = e.Bounds.Height - 5
-                e.Graphics.FillRectangle(New SolidBrush(item.GetColor()), rect)
+                Using swatchBrush As New SolidBrush(item.GetColor())
+                    e.Graphics.FillRectangle(swatchBrush, rect)
+                End Using
                 e.Graphics.DrawRectangle(SystemPens.WindowText, rect)
                 textBrush = SystemBrushes.WindowText
                 ' The text is centred vertically. For example, a 20-pixel item with a 13-pixel
