@@ -105,6 +105,22 @@ Public Class WindowDialogsTests
         End Using
     End Sub
 
+    ''' <summary>A category file whose entry has no colour still leaves the all-categories entry selected.</summary>
+    <Fact>
+    Public Sub ACategoryWithoutColourLeavesAllCategoriesSelected()
+        Dim categoryFile As String = String.Concat(App.AppPaths.ConfigurationPath, App.TaskTree.ResourceStrings.CategoryFileName)
+        System.IO.Directory.CreateDirectory(App.AppPaths.ConfigurationPath)
+        System.IO.File.WriteAllText(categoryFile, "<categories><" & App.TaskTree.ResourceStrings.CategoryElementName & " " & App.TaskTree.ResourceStrings.NameAttribute & "=""Reports"" /></categories>")
+        Try
+            Using window As New App.TaskTree.MainForm()
+                GetType(App.TaskTree.MainForm).GetMethod("LoadTaskCategories", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, Nothing)
+                Assert.Equal(App.TaskTree.ResourceStrings.AllCategories, CType(window.cbTaskListCategory.SelectedItem, CategoryItem)?.CategoryName)
+            End Using
+        Finally
+            System.IO.File.Delete(categoryFile)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WebSingleSignonDashboardOpensTheSiteSignInDashboard()
         Using window As New App.TaskTree.MainForm()
