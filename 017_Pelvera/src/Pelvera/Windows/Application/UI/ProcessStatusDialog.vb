@@ -300,7 +300,9 @@ Namespace Pelvera.Windows.Application.UI
         Private Sub UpdateUIControls()
             Try
                 If (m_resourceManger IsNot Nothing) Then
-                    lblStatus.Text = m_resourceManger.GetString(Me.Name + My.m.ѓ + lblStatus.Name)
+                    If previousStatusText Is Nothing Then
+                        lblStatus.Text = m_resourceManger.GetString(Me.Name + My.m.ѓ + lblStatus.Name)
+                    End If
                     cmdCancel.Text = m_resourceManger.GetString(Me.Name + My.m.ѓ + cmdCancel.Name)
                 End If
             Catch ex As Exception
@@ -309,8 +311,7 @@ Namespace Pelvera.Windows.Application.UI
         End Sub
 
         ''' <summary>
-        ''' Showing the dialog raises VisibleChanged, so any status text set before that is replaced
-        ''' by the resource text.
+        ''' Showing the dialog raises VisibleChanged. The label keeps any status text already shown.
         ''' </summary>
         Private Sub OnLanguageChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click, Me.EnabledChanged, Me.TextChanged, Me.VisibleChanged
             UpdateUIControls()
