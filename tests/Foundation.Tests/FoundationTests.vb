@@ -97,6 +97,49 @@ Public Class FoundationTests
     End Sub
 
     <Fact>
+    Public Sub GetCSVMetadataTable_HeaderNamingAColumnThreeTimes_KeepsEveryColumnAndRow()
+        Dim csv As String = Path.Combine(_folder, "repeated.csv")
+        File.WriteAllText(csv, "Tag,Tag,Tag" & Environment.NewLine & "a,b,c" & Environment.NewLine)
+        Dim message As String = Nothing
+
+        Dim table As DataTable = TextReader.GetCSVMetadataTable(csv, ",", 1, TextReader.GetFileLinesCount(csv, message), message)
+
+        Assert.Equal(3, table.Columns.Count)
+        Assert.Equal("c", table.Rows(0)(2))
+    End Sub
+
+    <Fact>
+    Public Sub GetCSVMetadataTable_TabDelimitedRowStartingWithAnEmptyField_KeepsItsColumns()
+        Dim tsv As String = Path.Combine(_folder, "tabs.txt")
+        File.WriteAllText(tsv, "Name" & vbTab & "Title" & Environment.NewLine & vbTab & "First" & Environment.NewLine)
+        Dim message As String = Nothing
+
+        Dim table As DataTable = TextReader.GetCSVMetadataTable(tsv, vbTab, 1, TextReader.GetFileLinesCount(tsv, message), message)
+
+        Assert.Equal("First", table.Rows(0)("Title"))
+    End Sub
+
+    <Fact>
+    Public Sub GetCSVMetadataTable_ReaderAskedForTheSameRowTwice_Returns()
+        Dim csv As String = Path.Combine(_folder, "rows.csv")
+        File.WriteAllText(csv, "Name,Title" & Environment.NewLine & "a.txt,First" & Environment.NewLine & "b.txt,Second" & Environment.NewLine)
+        Dim reader As New TextReader()
+        Dim message As String = Nothing
+        reader.InitializeReader(csv)
+        Try
+            reader.GetCSVMetadataTable(csv, ",", 0, message)
+            reader.GetCSVMetadataTable(csv, ",", 1, message)
+
+            Dim again As Tasks.Task(Of DataTable) = Tasks.Task.Run(Function() reader.GetCSVMetadataTable(csv, ",", 1, message))
+
+            Assert.True(again.Wait(5000))
+            Assert.Equal(1, again.Result.Rows.Count)
+        Finally
+            reader.CloseReader()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GetCSVMetadataTable_MissingFile_ReportsTheErrorAndLogsIt()
         Dim message As String = Nothing
         Dim linesBefore As Integer = File.ReadAllLines(LogFile).Length
