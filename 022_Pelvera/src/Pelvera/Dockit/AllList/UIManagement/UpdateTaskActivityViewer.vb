@@ -1246,6 +1246,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                             Finally
                                 loader.OnEndPage()
                             End Try
+                            If processStatusUpdater.IsCancelRequested Then
+                                Exit Do
+                            End If
                         Loop
                     Else
                         Do While actualRowCount < totalRowCount AndAlso dataReader.Read
@@ -1364,6 +1367,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                         Finally
                             loader.OnEndPage()
                         End Try
+                        If processStatusUpdater.IsCancelRequested Then
+                            Exit Do
+                        End If
                     Loop
                 Else
                     ' Shown when the file failed to open or nothing was ignored.
