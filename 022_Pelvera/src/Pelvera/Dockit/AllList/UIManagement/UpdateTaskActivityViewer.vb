@@ -1959,6 +1959,8 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Dim isTaskCompleted As Boolean = False
             Dim taskStatisticsDataTable As New DataTable
             Try
+                taskStatisticsDataTable.Columns.Add(DataCaptions.CountName)
+                taskStatisticsDataTable.Columns.Add(DataCaptions.CountValue)
 
                 Try
                     updateRunner = New TaskRunnerCore("", "", Nothing, SPAuthenticationMode.Claims, Nothing)
@@ -2076,8 +2078,6 @@ Namespace Pelvera.Dockit.AllList.UIManagement
 
                             processStatusUpdater.OnProcessStatusUpdate(FrameworkStringResources.SavingFileResult, 0)
 
-                            taskStatisticsDataTable.Columns.Add(DataCaptions.CountName)
-                            taskStatisticsDataTable.Columns.Add(DataCaptions.CountValue)
                             taskStatisticsDataTable.NewRow()
                             taskStatisticsDataTable.Rows.Add(DataCaptions.TaskStatistics)
                             ' A row holding the column names is added as data after the title row,
