@@ -2317,15 +2317,20 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     If totalRowCount >= 65535 Then
                         totalFileSheets = 65535
                         totalRowCount = totalRowCount - 65535
-                        OpenXmlManager.Write(FileName, fileSheetName, result)
-                        result.Rows.Clear()
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                        End If
                         fileSheetIndex = fileSheetIndex + 1
                     Else
                         totalFileSheets = CInt(totalRowCount)
                         totalRowCount = 0
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                            fileSheetIndex = fileSheetIndex + 1
+                        End If
                     End If
-                    ' The first sheet has the bare name. From the second sheet on, the index is
-                    ' appended, so index 2 gives the base name followed by 2.
+                    ' A log that fits one sheet gets the bare name. A longer log's sheets are numbered
+                    ' from 1, so its second sheet gets the base name followed by 2.
                     fileSheetName = TabCaptions.UpdateTaskErrorActivityDetails & IIf(fileSheetIndex = 0, String.Empty, fileSheetIndex)
                     processStatusUpdater.MarqueeStyle = True
                     Dim i As Long = 0
@@ -2469,12 +2474,17 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     If totalRowCount >= 65535 Then
                         totalFileSheets = 65535
                         totalRowCount = totalRowCount - 65535
-                        OpenXmlManager.Write(FileName, fileSheetName, result)
-                        result.Rows.Clear()
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                        End If
                         fileSheetIndex = fileSheetIndex + 1
                     Else
                         totalFileSheets = CInt(totalRowCount)
                         totalRowCount = 0
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                            fileSheetIndex = fileSheetIndex + 1
+                        End If
                     End If
                     fileSheetName = TaskActivityDetailsIgnoredSheetName & IIf(fileSheetIndex = 0, String.Empty, fileSheetIndex)
                     processStatusUpdater.MarqueeStyle = True
@@ -2679,12 +2689,17 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     If totalRowCount >= 65535 Then
                         totalFileSheets = 65535
                         totalRowCount = totalRowCount - 65535
-                        OpenXmlManager.Write(FileName, fileSheetName, result)
-                        result.Rows.Clear()
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                        End If
                         fileSheetIndex = fileSheetIndex + 1
                     Else
                         totalFileSheets = CInt(totalRowCount)
                         totalRowCount = 0
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                            fileSheetIndex = fileSheetIndex + 1
+                        End If
                     End If
                     fileSheetName = TaskDetailedSheetName & IIf(fileSheetIndex = 0, String.Empty, fileSheetIndex)
                     processStatusUpdater.MarqueeStyle = True
@@ -2725,7 +2740,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                 Loop
 
 
-                ' The table is written once, under TaskActivityDetailsSheetName, after all passes.
+                ' The last page is written under TaskActivityDetailsSheetName, after all passes.
                 OpenXmlManager.Write(FileName, TaskActivityDetailsSheetName, result)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskActivityViewer.myAssemblyName, SaveErrorOccured, TaskResults, ex.Message)
@@ -2737,6 +2752,16 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             End Try
         End Sub
 
+
+        ''' <summary>
+        ''' Writes a full page of a log to its sheet and starts the next page with the caption row.
+        ''' </summary>
+        Private Sub WritePageSheet(ByVal FileName As String, ByVal sheetName As String, ByVal table As DataTable)
+            Dim captions As Object() = table.Rows(0).ItemArray
+            OpenXmlManager.Write(FileName, sheetName, table)
+            table.Rows.Clear()
+            table.Rows.Add(captions)
+        End Sub
 
         ''' <summary>
         ''' Runs one statement on its own connection to create a sheet. On failure it logs and shows
