@@ -2558,7 +2558,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Dim dataReader As OleDbDataReader = Nothing
             Dim fileSheetName As String = Nothing
             Dim processStarted As Boolean = False
-            Dim activityFileConnection As OleDbConnection
+            Dim activityFileConnection As OleDbConnection = Nothing
             Dim totalNumberOfErrorMessages As Long
             Dim totalNumberOfWarningMessages As Long
             Dim totalNumberOfIgnoredMessages As Long
@@ -2744,10 +2744,24 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                 OpenXmlManager.Write(FileName, TaskActivityDetailsSheetName, result)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskActivityViewer.myAssemblyName, SaveErrorOccured, TaskResults, ex.Message)
+                MessageBox.Show(processStatusUpdater.UpdaterUI, ex.Message, ResultWriteErrorCaption, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 If result IsNot Nothing Then
                     result.Dispose()
                     result = Nothing
+                End If
+                If dataReader IsNot Nothing Then
+                    If Not dataReader.IsClosed Then
+                        dataReader.Close()
+                    End If
+                    dataReader = Nothing
+                End If
+                If activityFileConnection IsNot Nothing Then
+                    If activityFileConnection.State <> ConnectionState.Closed Then
+                        activityFileConnection.Close()
+                    End If
+                    activityFileConnection.Dispose()
+                    activityFileConnection = Nothing
                 End If
             End Try
         End Sub
