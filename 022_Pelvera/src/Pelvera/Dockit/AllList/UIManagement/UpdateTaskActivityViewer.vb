@@ -1752,6 +1752,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     exportItemsDialog.UpdateItemsMode = True
                     exportItemsDialog.IsUpdateMode = True
                     exportItemsDialog.ShowDialog(_settingsActivityView.View.ParentForm)
+                    exportItemsDialog.Dispose()
 
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideCopyListDataResultLink OrElse e.Url.AbsolutePath = GuideResourceFiles.GuideCopyListItemFilesResultLink Then
                     e.Cancel = True
@@ -1767,6 +1768,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     exportItemsDialog.UpdateItemsMode = True
                     exportItemsDialog.IsUpdateMode = False
                     exportItemsDialog.ShowDialog(_settingsActivityView.View.ParentForm)
+                    exportItemsDialog.Dispose()
 
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideLibrarySetupLink OrElse e.Url.AbsolutePath = GuideResourceFiles.GuideMetadataFileLink Then
                     e.Cancel = True
@@ -1786,6 +1788,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     Else
                         MessageBox.Show(String.Format(GuideResourceFiles.MetadataFileNotFound, updateTaskSettings.Lookup.MetadataFile), DataCaptions.MetaDataFile, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If
+                    importMetadataDiaLog.Dispose()
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideFileBatchLink OrElse e.Url.AbsolutePath = GuideResourceFiles.OnDemandFilebatchLink Then
                     e.Cancel = True
                     Dim importMetadataDiaLog As New DataFileViewerDialog
@@ -1804,6 +1807,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     Else
                         MessageBox.Show(String.Format(GuideResourceFiles.MetadataFileNotFound, updateTaskSettings.BatchOptions.BatchFileName), DataCaptions.FileBatchFileTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If
+                    importMetadataDiaLog.Dispose()
 
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideWebSsoLink Then
                     e.Cancel = True
