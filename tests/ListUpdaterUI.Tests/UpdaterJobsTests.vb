@@ -76,9 +76,9 @@ Public Class UpdaterJobsTests
             End Using
             Assert.Equal({"UpdateTaskStatistics", "UpdateTaskIgnoredActivity", "UpdateTaskErrorActivityDetails", "UpdateTaskRecordLevelActivity", "UpdateTaskSettings", "UpdateTaskResolutionToCommonErrors"}, tabs)
             Assert.Equal(1, statisticsRows)
-            ' Of the sheets only the detailed log's comes out here: its rows are read through Jet OLE DB (none under Mono),
-            ' and the statistics sheet of a run without lists is not written (README).
-            Assert.Equal({"TaskActivityDetailsSheetName"}, OpenXmlManager.Getsheets(workbook).ToArray())
+            ' The statistics sheet (a run without lists: its no-activity row) and the detailed log's, whose rows are read
+            ' through Jet OLE DB (none under Mono).
+            Assert.Equal({"TaskStatisticsSheetName", "TaskActivityDetailsSheetName"}, OpenXmlManager.Getsheets(workbook).ToArray())
             Assert.Equal(lookupFile, TaskSettings.CreateInstance("UpdateContacts", "LibraryTaskTypeName", Path.Combine(logFolder, "TaskOptionsFileName")).BatchOptions.BatchFileName)
             Assert.False(ListUpdater.Startup.Run({"UpdateContacts", "LibraryTaskTypeName", "results", Path.Combine(root, "NoRun")}))
         Finally
