@@ -506,11 +506,13 @@ Partial Public Class ActivityLogReport
                 ' the loop reads on past it.
                 Do While intCount < skipCount AndAlso oReader.Read()
                     Try
-                        ' When the id column is DBNull, intOpsId keeps the previous row's value.
+                        ' When the id column is DBNull, intOpsId is set to 0.
                         ' When the text does not parse, TryParse sets it to 0, and 0 is excluded
                         ' by the next test.
                         If Not oReader(ReportStrings.COLUMN_OPID) Is DBNull.Value Then
                             Integer.TryParse(CStr(oReader(ReportStrings.COLUMN_OPID)), intOpsId)
+                        Else
+                            intOpsId = 0
                         End If
                         ' Only rows with a negative operation id feed the summary.
                         If intOpsId < 0 Then
