@@ -216,9 +216,9 @@ Partial Public Class ActivityLogReport
         Dim istotalExceedsThreshold As Boolean
 
         If TypeOf c Is PagedReportWriter Then
-          ' This code never lowers TotalRowCount, so the loop ends only when the writer lowers it
-          ' or a page fails. Cancelling leaves only the current page's inner loop.
-          While c.TotalRowCount > 0 And pStatus
+          ' This code never lowers TotalRowCount, so the loop ends only when the writer lowers it,
+          ' a page fails or the user cancels, which also leaves the current page's inner loop.
+          While c.TotalRowCount > 0 And pStatus And Not ProgressHelper.IsCancelled()
             Try
               c.OnBeginPage()
 
