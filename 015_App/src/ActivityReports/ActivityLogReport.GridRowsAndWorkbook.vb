@@ -218,7 +218,7 @@ Partial Public Class ActivityLogReport
             If e.Url.AbsolutePath = ReportStrings.ItemsToExportPath() OrElse e.Url.AbsolutePath = ReportStrings.ItemsToExportPathAlt() Then
                 ' Cancelling keeps the browser on the report page. The link only opens a dialog.
                 e.Cancel = True
-                Dim searchForm As New ItemImport.PagedExportForm()
+                Using searchForm As New ItemImport.PagedExportForm()
                 ' The settings come from the activity log folder. The metadata and batch links
                 ' read them from the protocol log folder instead.
                 newsettings = TaskSettings.Open(Me.TaskName, Me.TaskType, ActivityLogPath + ReportStrings.TaskSettingsFileName())
@@ -235,21 +235,23 @@ Partial Public Class ActivityLogReport
                 searchForm.settingname = newsettings.GetSettingName()
                 searchForm.ItemsToExportMode = True
                 searchForm.ShowDialog(CallByName(Me.HostView.View, ReportStrings.ViewOwnerMemberName(), CallType.Get))
+                End Using
 
             ElseIf e.Url.AbsolutePath = ReportStrings.MetadataPath() OrElse _
             e.Url.AbsolutePath = ReportStrings.MetadataPathAlt() Then
                 e.Cancel = True
-                Dim searchForm As New ItemImport.PagedExportForm()
+                Using searchForm As New ItemImport.PagedExportForm()
                 newsettings = TaskSettings.Open(Me.TaskName, Me.TaskType, AppEnvironment.AppPaths.GetProtocolLogFolder())
                 newsettings.LoadSettings(True)
                 ' Nothing happens when the metadata folder does not exist.
                 If Directory.Exists(newsettings.Metadata.MetadataFileExportPath) Then
                     Process.Start(newsettings.Metadata.MetadataFileExportPath)
                 End If
+                End Using
             ElseIf e.Url.AbsolutePath = ReportStrings.BatchFilePath() OrElse _
             e.Url.AbsolutePath = ReportStrings.BatchFilePathAlt() Then
                 e.Cancel = True
-                Dim searchForm As New ItemImport.PagedExportForm()
+                Using searchForm As New ItemImport.PagedExportForm()
                 newsettings = TaskSettings.Open(Me.TaskName, Me.TaskType, AppEnvironment.AppPaths.GetProtocolLogFolder())
                 newsettings.LoadSettings(True)
                 If IO.File.Exists(newsettings.BatchOptions.BatchFileName) Then
@@ -264,6 +266,7 @@ Partial Public Class ActivityLogReport
                 Else
                     MessageBox.Show(String.Format(ReportStrings.BatchFileNotFoundMessage(), newsettings.BatchOptions.BatchFileName), ReportStrings.BatchFileNotFoundCaption(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
+                End Using
             ElseIf e.Url.AbsolutePath = ReportStrings.SessionPath() OrElse _
             e.Url.AbsolutePath = ReportStrings.SessionPathAlt() Then
                 e.Cancel = True
@@ -410,9 +413,11 @@ Partial Public Class ActivityLogReport
                     sheetWriter2.Dispose()
                 End Try
             End If
+            Dim baseName As String = fileName
+            If baseName.EndsWith(ReportStrings.ExcelFileExtension(), StringComparison.OrdinalIgnoreCase) Then baseName = baseName.Substring(0, baseName.Length - ReportStrings.ExcelFileExtension().Length)
             If dict(ReportStrings.OriginalFileKey()) Then
                 ' The copy's name comes from replacing the Excel extension with the suffix.
-                Dim targetFile As String = fileName.Replace(ReportStrings.ExcelFileExtension(), ReportStrings.OriginalFileSuffix())
+                Dim targetFile As String = baseName & ReportStrings.OriginalFileSuffix()
                 WriteTemplateWorkbook(targetFile)
             End If
             If dict(ReportStrings.HtmlReportKey()) Then
@@ -420,7 +425,7 @@ Partial Public Class ActivityLogReport
                 ' The HTML export reads the settings file from the activity log folder and uses
                 ' the report browser.
                 Dim htmlExporter As New App.ImportOptions.ExportReport(Me.TaskName, Me.TaskType, DirectCast(Me.HostView.ContentView, WebBrowser), Me.ActivityLogPath + ReportStrings.TaskSettingsFileName(), True)
-                htmlExporter.FileName = fileName.Replace(ReportStrings.ExcelFileExtension(), ReportStrings.HtmlFileExtension())
+                htmlExporter.FileName = baseName & ReportStrings.HtmlFileExtension()
                 htmlExporter.Export()
             End If
             processStatusUpdater1.UpdateStatus(ReportStrings.ExportProgressText(), 100)
