@@ -603,6 +603,7 @@ Partial Public Class ActivityLogView
 
     Private Sub OnCellClickOpenLink(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         Dim dgv As DataGridView = CType(sender, DataGridView)
+        If e.ColumnIndex < 0 Then Return
         Dim dgvc As DataGridViewColumn = dgv.Columns(e.ColumnIndex)
         If TypeOf dgvc Is DataGridViewLinkColumn Then
             Me.OpenSelectedItem(CType(sender, DataGridView))
@@ -611,6 +612,7 @@ Partial Public Class ActivityLogView
 
     Private Sub OnCellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         Dim dgv As TreeGridView = CType(sender, TreeGridView)
+        If e.ColumnIndex < 0 Then Return
         Dim dgvc As DataGridViewColumn = dgv.Columns(e.ColumnIndex)
         If TypeOf dgvc Is DataGridViewLinkColumn Then
             Me.OpenLinkedFile(CType(sender, TreeGridView))
