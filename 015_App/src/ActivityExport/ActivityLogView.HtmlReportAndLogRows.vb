@@ -142,10 +142,15 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         For Each keyValueName As KeyValuePair(Of String, String) In _columnNames
             ' Rows are numbered from 0 in enumeration order, so three settings get indexes 0, 1
             ' and 2.
-            activityFileHtml.AppendLine(StringResources.cos() & count & StringResources.cot() & keyValueName.Key & StringResources.cou() & keyValueName.Value & StringResources.cov())
+            activityFileHtml.AppendLine(StringResources.cos() & count & StringResources.cot() & HtmlText(keyValueName.Key) & StringResources.cou() & HtmlText(keyValueName.Value) & StringResources.cov())
             count += 1
         Next
     End Sub
+
+    Private Shared Function HtmlText(ByVal value As String) As String
+        If value Is Nothing Then Return String.Empty
+        Return value.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;").Replace("'", "&#39;")
+    End Function
 
     Private Sub WriteSectionStart()
         activityFileHtml.AppendLine(StringResources.cor())
