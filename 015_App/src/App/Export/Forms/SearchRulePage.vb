@@ -449,6 +449,7 @@ Friend Class SearchRulePage
         If result = Windows.Forms.DialogResult.OK Then
             LoadProps(objTaskSettings)
         End If
+        frm.Dispose()
     End Sub
 #End Region
     Private Sub RemoveRuleButton_Clicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveRuleButton.Click
@@ -473,6 +474,7 @@ Friend Class SearchRulePage
         If Me.Validate() Then
             Dim TrialSearchresultform As New SearchResultsUI.SearchResultForm(objTaskSettings)
             TrialSearchresultform.ShowDialog()
+            TrialSearchresultform.Dispose()
         End If
     End Sub
 
@@ -604,6 +606,7 @@ Friend Class SearchRulePage
         If options.ShowDialog = Windows.Forms.DialogResult.OK Then
             objSearchParams = options.GetSearchParams()
         End If
+        options.Dispose()
     End Sub
 
     ''' <summary>
@@ -660,18 +663,26 @@ Friend Class SearchRulePage
             Dim rule As RuleInfo = CType(RulesList.Items(loopIndex), RuleInfo)
             Dim strRuleCriteria = rule.InternalRule.TrimStart
             If strRuleCriteria.StartsWith(FinalStr.strand1, StringComparison.InvariantCultureIgnoreCase) Then
-                rule.InternalRule = rule.InternalRule.Replace(FinalStr.strand1, op)
-                rule.DisplayRule = rule.DisplayRule.Replace(FinalStr.strand1, op)
+                rule.InternalRule = ReplaceLeadingWord(rule.InternalRule, FinalStr.strand1, op)
+                rule.DisplayRule = ReplaceLeadingWord(rule.DisplayRule, FinalStr.strand1, op)
 
             ElseIf strRuleCriteria.StartsWith(FinalStr.stror1, StringComparison.InvariantCultureIgnoreCase) Then
-                rule.InternalRule = rule.InternalRule.Replace(FinalStr.stror1, op)
-                rule.DisplayRule = rule.DisplayRule.Replace(FinalStr.stror1, op)
+                rule.InternalRule = ReplaceLeadingWord(rule.InternalRule, FinalStr.stror1, op)
+                rule.DisplayRule = ReplaceLeadingWord(rule.DisplayRule, FinalStr.stror1, op)
             End If
             RulesList.Items.RemoveAt(loopIndex)
             RulesList.Items.Insert(loopIndex, rule)
 
         Next
     End Sub
+
+    Private Shared Function ReplaceLeadingWord(ByVal text As String, ByVal oldWord As String, ByVal newWord As String) As String
+        Dim start As Integer = text.Length - text.TrimStart().Length
+        If text.Substring(start).StartsWith(oldWord, StringComparison.InvariantCultureIgnoreCase) Then
+            Return text.Substring(0, start) & newWord & text.Substring(start + oldWord.Length)
+        End If
+        Return text
+    End Function
     ''' <summary>
     ''' The connective is replaced by an empty string while the list is empty, so the first rule has
     ''' none. A sub-rule is built only for metadata columns that have an internal name.
