@@ -20,8 +20,10 @@ Friend Class MetadataColumnsPage
         metadataOptions = taskSettings.Metadata
         Me.InitializeComponent()
         ' The icons are 16 by 16 to match the picture boxes.
-        Me.AllColumnsPictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
-        Me.UserDefinedColumnsPictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using infoIcon As New Icon(SystemIcons.Information, 16, 16)
+            Me.AllColumnsPictureBox.Image = infoIcon.ToBitmap()
+            Me.UserDefinedColumnsPictureBox.Image = infoIcon.ToBitmap()
+        End Using
     End Sub
 
     Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
