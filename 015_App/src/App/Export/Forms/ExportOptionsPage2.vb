@@ -28,8 +28,10 @@ Friend Class ExportOptionsPage2
         ' or Save.
         m_currentTaskSettings.ViewOptions.IsViewOnly = False
         InitializeComponent()
-        AllColumnsPictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
-        UserDefinedColumnsPictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using infoIcon As New Icon(SystemIcons.Information, 16, 16)
+            AllColumnsPictureBox.Image = infoIcon.ToBitmap()
+            UserDefinedColumnsPictureBox.Image = infoIcon.ToBitmap()
+        End Using
     End Sub
 
 #End Region 'Constructors
