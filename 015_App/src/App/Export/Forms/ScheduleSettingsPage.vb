@@ -75,7 +75,9 @@ Partial Public Class ScheduleSettingsPage
         UpdateDateTimeFormat()
         ' The warning icon is set only by this constructor. The Friend constructor leaves the
         ' picture box without an image.
-        ProfilePictureBox.Image = New Icon(SystemIcons.Warning, 16, 16).ToBitmap()
+        Using warningIcon As New Icon(SystemIcons.Warning, 16, 16)
+            ProfilePictureBox.Image = warningIcon.ToBitmap()
+        End Using
     End Sub
 
     Friend Sub New(ByVal settings As Pelvera.SPListX.Exporting.Model.TaskSettings)
