@@ -28,7 +28,9 @@ Partial Public Class MetadataSettingsWizardPage
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        FieldDefinitionImageBox.Image = (New Icon(SystemIcons.Information, 16, 16).ToBitmap())
+        Using infoIcon As New Icon(SystemIcons.Information, 16, 16)
+            FieldDefinitionImageBox.Image = infoIcon.ToBitmap()
+        End Using
 
     End Sub
 
