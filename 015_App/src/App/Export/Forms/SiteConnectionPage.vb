@@ -463,6 +463,7 @@ Public Class SiteConnectionPage
         Dim profileName As String
         Dim newProfileForm As New ConnectionDialog()
         newProfileForm.ShowDialog(Me)
+        newProfileForm.Dispose()
         ' The current name is captured before PopulateProfiles clears the list, then reselected
         ' once the list is refilled after the dialog.
         profileName = ProfileList.Text
