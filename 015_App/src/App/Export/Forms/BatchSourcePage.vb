@@ -214,6 +214,7 @@ Public Class BatchSourcePage
     Private Sub ProfileBrowseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
         Dim credManagement As SearchResultsUI.ConnectionDialog = New SearchResultsUI.ConnectionDialog()
         credManagement.ShowDialog(Me)
+        credManagement.Dispose()
         ' The current name is captured before the list reload, which clears the items, and is
         ' reselected afterwards if it still exists.
         Dim LastCredentialProfile As String = ProfileList.Text
