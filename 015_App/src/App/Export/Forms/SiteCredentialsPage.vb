@@ -329,6 +329,7 @@ Public Class SiteCredentialsPage
 
         Dim f As New SearchResultsUI.ConnectionDialog
         f.ShowDialog(Me)
+        f.Dispose()
 
         ' The name is read before PopulateProfileComboBox clears the items, so it can be
         ' reselected afterwards.
