@@ -581,8 +581,8 @@ Partial Public Class BatchExportPage2
     ''' <summary>
     ''' Copies the embedded sample into VFCurrentDirectory and opens it with the shell's default
     ''' application. The buffer bt(4096) holds 4097 bytes. The file is opened only after every
-    ''' stream is closed. If an earlier copy exists, it is still opened when the copy step fails and
-    ''' is logged.
+    ''' stream is closed. An earlier copy is replaced; if the copy step fails, that is logged and
+    ''' what was written is still opened.
     ''' </summary>
     Private Sub ShowBatchFileSample(ByVal bfsCase As BatchFileShowCase)
         Dim fs As FileStream = Nothing
@@ -596,11 +596,11 @@ Partial Public Class BatchExportPage2
 
             If bfsCase = BatchFileShowCase.XLS Then
                 resourceStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Constants.Common.SampleExcelFileResource)
-                fs = New FileStream(AppPaths.VFCurrentDirectory & Constants.Common.Backslash & Constants.Common.SampleXLSFileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                fs = New FileStream(AppPaths.VFCurrentDirectory & Constants.Common.Backslash & Constants.Common.SampleXLSFileName, FileMode.Create, FileAccess.ReadWrite)
             Else
                 If bfsCase = BatchFileShowCase.CSV Then
                     resourceStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Constants.Common.SampleCSVFileResource)
-                    fs = New FileStream(AppPaths.VFCurrentDirectory & Constants.Common.Backslash & Constants.Common.SampleCSVFileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    fs = New FileStream(AppPaths.VFCurrentDirectory & Constants.Common.Backslash & Constants.Common.SampleCSVFileName, FileMode.Create, FileAccess.ReadWrite)
                 End If
             End If
 
