@@ -167,4 +167,25 @@ Public Class TaskWizardSaveTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The metadata type step (ExportOptionsPage4) clears the metadata file name mask when the type changes; a mask
+    ''' entered afterwards on the metadata file step stays when the user comes back to the type step and leaves it again.
+    ''' </summary>
+    <Fact>
+    Public Sub AMaskEnteredAfterTheMetadataTypeChangedIsKeptWhenTheTypeStepIsSavedAgain()
+        Dim task As TaskSettings = TaskSettings.CreateTaskSettings(String.Empty, App.Strings.StringTable.ExportTaskViewType())
+        task.Metadata.MetadataType = MetadataOptions.ExportMetadataType.Metadata
+        Using host As New Panel()
+            Dim page As New App.Export.Forms.ExportOptionsPage4("MetadataType", task)
+            page.Navigator = New ExportTaskForms.ExportTaskView(host, task)
+            page.Load()
+            page.DefaultViewOption.Checked = True
+            page.Save()
+            task.Metadata.MetadataFileNameMask = "report-{ListName}"
+            page.Save()
+        End Using
+        Assert.Equal(MetadataOptions.ExportMetadataType.View, task.Metadata.MetadataType)
+        Assert.Equal("report-{ListName}", task.Metadata.MetadataFileNameMask)
+    End Sub
+
 End Class
