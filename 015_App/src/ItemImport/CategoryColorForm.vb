@@ -272,7 +272,7 @@ Public Class CategoryColorForm
                 End If
                 Dim text As Brush = SystemBrushes.WindowText
 
-                e.Graphics.DrawString(col_item.Name, Me.Font, text, e.Bounds.X + View.X + View.Width + 2, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                e.Graphics.DrawString(col_item.Name, Me.Font, text, View.X + View.Width + 2, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
                 If (e.State And DrawItemState.NoFocusRect) = DrawItemState.None Then
                     e.DrawFocusRectangle()
                 End If
