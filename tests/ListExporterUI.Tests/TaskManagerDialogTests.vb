@@ -72,4 +72,23 @@ Public Class TaskManagerDialogTests
         Assert.Equal("3128", settings.Port)
     End Sub
 
+    <Fact>
+    Public Sub ProxySettingsCommandWithNoProxyStopsTheProxyInUse()
+        Dim previous As System.Net.IWebProxy = System.Net.WebRequest.DefaultWebProxy
+        ' A proxy the session already uses, as a manual choice earlier in it sets.
+        System.Net.WebRequest.DefaultWebProxy = New System.Net.WebProxy("http://proxy.test.local:3128")
+        Try
+            Using window As New App.TaskTree.MainForm()
+                ClickAndAnswer(Of ItemImport.ProxySettingsForm)(window.ProxySettingsToolStripMenuItem,
+                    Sub(dialog)
+                        Find(Of RadioButton)(dialog, "DonotProxyRadioButton").Checked = True
+                        Find(Of Button)(dialog, "OK_Button").PerformClick()
+                    End Sub)
+            End Using
+            Assert.Null(System.Net.WebRequest.DefaultWebProxy)
+        Finally
+            System.Net.WebRequest.DefaultWebProxy = previous
+        End Try
+    End Sub
+
 End Class
