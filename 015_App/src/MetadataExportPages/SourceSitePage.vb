@@ -450,8 +450,9 @@ Public Class SourceSitePage
         updateAuthBasicFormView()
 
         Dim selectedProfile As String
-        Dim m As SharePointSearch.ProfileManagerForm = New SharePointSearch.ProfileManagerForm()
-        m.ShowDialog(Me)
+        Using m As SharePointSearch.ProfileManagerForm = New SharePointSearch.ProfileManagerForm()
+            m.ShowDialog(Me)
+        End Using
 
         selectedProfile = ProfileList.Text
 
