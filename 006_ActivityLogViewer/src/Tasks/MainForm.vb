@@ -208,10 +208,12 @@ Namespace Tasks
             If TypeOf viewer Is Legacy.LegacyLogViewer Then
                 Dim dialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
                 dialog.ShowDialog(Me)
+                dialog.Dispose()
                 dialog = Nothing
             ElseIf TypeOf viewer Is Loaders.LoaderLogViewer Then
                 Dim viewerDialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
                 viewerDialog.ShowDialog(Me)
+                viewerDialog.Dispose()
                 viewerDialog = Nothing
             End If
         End Sub
