@@ -238,10 +238,12 @@ Partial Public Class ActivityLogViewerForm
         If TypeOf (viewer) Is Legacy.LegacyLogViewer Then
             Dim dialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
             dialog.ShowDialog(Me)
+            dialog.Dispose()
             dialog = Nothing
         ElseIf TypeOf (viewer) Is Loaders.LoaderLogViewer Then
             Dim dialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
             dialog.ShowDialog(Me)
+            dialog.Dispose()
             dialog = Nothing
         End If
     End Sub
