@@ -1343,7 +1343,7 @@ Partial Public Class ScheduleSettingsPage
                 Using ColorBrush As New SolidBrush(ObjItem.Color)
                     e.Graphics.FillRectangle(ColorBrush, rectColor)
                 End Using
-                ' The text begins at Bounds.X + rect.X + 15 + 5. For Bounds.X of 0 that is 22,
+                ' The text begins at rect.X + 15 + 5. For Bounds.X of 0 that is 22,
                 ' which is 5 px right of the swatch. It is centered vertically as (Height −
                 ' Font.Height) / 2.
                 e.Graphics.DrawRectangle(SystemPens.WindowText, rectColor)
@@ -1354,7 +1354,7 @@ Partial Public Class ScheduleSettingsPage
 
                 ' Write the item text
 
-                e.Graphics.DrawString(ObjItem.Name, Me.Font, textColor, e.Bounds.X + rectColor.X + rectColor.Width + 5, CSng(e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2))
+                e.Graphics.DrawString(ObjItem.Name, Me.Font, textColor, rectColor.X + rectColor.Width + 5, CSng(e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2))
 
                 ' Draw the focus rectangle
 
