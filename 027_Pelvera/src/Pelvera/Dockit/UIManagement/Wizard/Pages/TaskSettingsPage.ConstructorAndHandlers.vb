@@ -172,12 +172,14 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                     ' This leaves a 2 px top margin and a 3 px bottom margin. For example, a 16 px
                     ' item gets an 11 px swatch starting at Y + 2.
                     swatch.Height = e.Bounds.Height - 5
-                    e.Graphics.FillRectangle(New SolidBrush(info.Color), swatch)
+                    Using swatchBrush As New SolidBrush(info.Color)
+                        e.Graphics.FillRectangle(swatchBrush, swatch)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, swatch)
                     Dim textBrush As Brush = SystemBrushes.WindowText
                     ' With Bounds.X = 0, the text starts at 2 + 15 + 5 = 22 px. A 16 px item with
                     ' a 13 px font puts the text 1.5 px below the item top, which centres it.
-                    e.Graphics.DrawString(info.Name, Me.Font, textBrush, e.Bounds.X + swatch.X + swatch.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                    e.Graphics.DrawString(info.Name, Me.Font, textBrush, swatch.X + swatch.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
                     If (e.State And DrawItemState.NoFocusRect) = 0 Then
                         e.DrawFocusRectangle()
                     End If
