@@ -21,6 +21,11 @@ Public Class CategoryColorForm
     ''' twice.
     ''' </summary>
     Dim preDefinedColors As New List(Of String)
+    ''' <summary>
+    ''' Names of category elements whose color could not be read. They are not shown in the grid
+    ''' and are kept in the file when the grid is saved.
+    ''' </summary>
+    Dim skippedNames As New List(Of String)
     Public Sub New(ByVal isPreSelectedRow As Boolean)
         InitializeComponent()
 
@@ -69,16 +74,23 @@ Public Class CategoryColorForm
                             ' the last column and row.
                             Dim DoucmentImage As Bitmap = New Bitmap(20, 15)
                             Using GraphicsImag As Graphics = Graphics.FromImage(DoucmentImage)
-                                Dim DocumentColor As Color = New Color()
-                                Dim CC As ColorConverter = New ColorConverter()
-                                DocumentColor = CType(CC.ConvertFromString(node.Attributes(ResourceStrings.fni).Value), System.Drawing.Color)
-                                Dim SB As SolidBrush = New SolidBrush(DocumentColor)
-                                GraphicsImag.FillRectangle(SB, 3, 3, 20, 15)
-                                GraphicsImag.DrawRectangle(System.Drawing.SystemPens.WindowText, 3, 3, 16, 11)
-                                dgvrow.CreateCells(CategoriesGrid, New Object() {DoucmentImage, node.Attributes(ResourceStrings.dug).Value})
-                                dgvrow.Tag = node.Attributes(ResourceStrings.fni).Value
-                                CategoriesGrid.Rows.Add(dgvrow)
-                                SB.Dispose()
+                                Try
+                                    Dim DocumentColor As Color = New Color()
+                                    Dim CC As ColorConverter = New ColorConverter()
+                                    DocumentColor = CType(CC.ConvertFromString(node.Attributes(ResourceStrings.fni).Value), System.Drawing.Color)
+                                    Dim SB As SolidBrush = New SolidBrush(DocumentColor)
+                                    GraphicsImag.FillRectangle(SB, 3, 3, 20, 15)
+                                    GraphicsImag.DrawRectangle(System.Drawing.SystemPens.WindowText, 3, 3, 16, 11)
+                                    dgvrow.CreateCells(CategoriesGrid, New Object() {DoucmentImage, node.Attributes(ResourceStrings.dug).Value})
+                                    dgvrow.Tag = node.Attributes(ResourceStrings.fni).Value
+                                    CategoriesGrid.Rows.Add(dgvrow)
+                                    SB.Dispose()
+                                Catch loadEx As Exception
+                                    ' A missing or unparsable color is logged, that element is
+                                    ' skipped and its name kept in skippedNames, and loading goes on.
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.fne, ResourceStrings.fnk, loadEx.Message)
+                                    skippedNames.Add(node.GetAttribute(ResourceStrings.dug))
+                                End Try
                             End Using
                         Next
                     End If
@@ -91,8 +103,8 @@ Public Class CategoryColorForm
                 btnDelete.Enabled = False
             End If
         Catch ex As Exception
-            ' Any failure, such as an unreadable file or a missing attribute, is only logged. Rows
-            ' added before the failure stay in the grid, and later nodes are skipped.
+            ' Any other failure, such as an unreadable file, is only logged. Rows added before the
+            ' failure stay in the grid, and later nodes are skipped.
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.fne, ResourceStrings.fnk, ex.Message)
         End Try
     End Sub
@@ -144,7 +156,7 @@ Public Class CategoryColorForm
                         Exit For
                     End If
                 Next
-                If Not categoryExists Then
+                If Not categoryExists AndAlso Not skippedNames.Contains(node.GetAttribute(ResourceStrings.dug)) Then
                     cateogoryToDelete.Add(node)
                 End If
             Next
@@ -254,13 +266,15 @@ Public Class CategoryColorForm
                 colorMarkerRect.Height = e.Bounds.Height - 5
                 ' The custom-color entry gets no swatch, only its text.
                 If itemInfo.Name <> ResourceStrings.enp Then
-                    e.Graphics.FillRectangle(New SolidBrush(itemInfo.Color), colorMarkerRect)
+                    Using swatch As New SolidBrush(itemInfo.Color)
+                        e.Graphics.FillRectangle(swatch, colorMarkerRect)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, colorMarkerRect)
                 End If
                 Dim textBrush As Brush = SystemBrushes.WindowText
 
                 'Draw the color name
-                e.Graphics.DrawString(itemInfo.Name, Me.Font, textBrush, e.Bounds.X + colorMarkerRect.X + colorMarkerRect.Width + 2, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                e.Graphics.DrawString(itemInfo.Name, Me.Font, textBrush, colorMarkerRect.X + colorMarkerRect.Width + 2, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
 
                 ' The focus rectangle is skipped when the state asks for no focus cue.
                 If (e.State And DrawItemState.NoFocusRect) = 0 Then
@@ -309,9 +323,20 @@ Public Class CategoryColorForm
                             Next
                         End If
                     Else
-                        ' Cancelling the color dialog selects the first item. That raises this
-                        ' handler again, which recolors the selected row with that color.
-                        cbColor.SelectedIndex = 0
+                        ' When the dialog is cancelled, the selected row's own color is selected
+                        ' again, so the row keeps its color. Without a selected row, item 0 is
+                        ' selected.
+                        If CategoriesGrid.SelectedRows.Count > 0 Then
+                            For Each item In cbColor.Items
+                                Dim itemInfo As RibbonLibrary.ColorInfo = item
+                                If itemInfo.Name = CategoriesGrid.SelectedRows(0).Tag Then
+                                    cbColor.SelectedItem = item
+                                    Exit For
+                                End If
+                            Next
+                        Else
+                            cbColor.SelectedIndex = 0
+                        End If
                     End If
                 Else
                     If CategoriesGrid.SelectedRows.Count > 0 Then
