@@ -144,6 +144,7 @@ Public Class ProxySettingsForm
                     ' Only manual-proxy fields are cleared. CredentialKind and ProfileName keep
                     ' their earlier values in this branch.
                     CleanUP()
+                    System.Net.WebRequest.DefaultWebProxy = Nothing
                 ElseIf IeProxySettingsRadioButton.Checked Then
                     proxySettings.Kind = ProxyKind.IE
                     CleanUP()
