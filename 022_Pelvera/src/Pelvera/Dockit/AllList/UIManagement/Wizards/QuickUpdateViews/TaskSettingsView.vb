@@ -1023,10 +1023,12 @@ Public Class TaskSettingsView
                 rcBox.Y = e.Bounds.Y + 2
                 rcBox.Width = 15
                 rcBox.Height = e.Bounds.Height - 5
-                e.Graphics.FillRectangle(New SolidBrush(changecolor.Color), rcBox)
+                Using swatchBrush As New SolidBrush(changecolor.Color)
+                    e.Graphics.FillRectangle(swatchBrush, rcBox)
+                End Using
                 e.Graphics.DrawRectangle(SystemPens.WindowText, rcBox)
                 Dim br As Brush = SystemBrushes.WindowText
-                e.Graphics.DrawString(changecolor.Name, Font, br, e.Bounds.X + rcBox.X + rcBox.Width + 5, e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2)
+                e.Graphics.DrawString(changecolor.Name, Font, br, rcBox.X + rcBox.Width + 5, e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2)
                 If (e.State And System.Windows.Forms.DrawItemState.NoFocusRect) = 0 Then ' If control has focus, draw the focus rectangle
                     e.DrawFocusRectangle()
                 End If
