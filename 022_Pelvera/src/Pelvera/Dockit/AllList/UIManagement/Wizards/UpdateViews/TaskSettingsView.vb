@@ -1344,11 +1344,13 @@ Public Class TaskSettingsView
                 colorRect.Width = 15
                 ' For example, a 15-pixel row gives a 15 by 10 swatch, inset 2 pixels.
                 colorRect.Height = e.Bounds.Height - 5
-                e.Graphics.FillRectangle(New SolidBrush(itemColor.Color), colorRect)
+                Using swatchBrush As New SolidBrush(itemColor.Color)
+                    e.Graphics.FillRectangle(swatchBrush, colorRect)
+                End Using
                 e.Graphics.DrawRectangle(SystemPens.WindowText, colorRect)
 
                 Dim txtBrush As Brush = SystemBrushes.WindowText
-                e.Graphics.DrawString(itemColor.Name, Font, txtBrush, e.Bounds.X + colorRect.X + colorRect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2)
+                e.Graphics.DrawString(itemColor.Name, Font, txtBrush, colorRect.X + colorRect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Font.Height) / 2)
 
                 If (e.State And DrawItemState.NoFocusRect) = 0 Then
                     e.DrawFocusRectangle()
