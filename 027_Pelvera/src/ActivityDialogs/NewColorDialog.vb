@@ -169,7 +169,9 @@ Public Class NewColorDialog
 
 
                     ' The Custom entry carries Color.Empty, so it is drawn without a swatch.
-                    e.Graphics.FillRectangle(New SolidBrush(x.Color), r)
+                    Using swatchBrush As New SolidBrush(x.Color)
+                        e.Graphics.FillRectangle(swatchBrush, r)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, r)
                 End If
 
@@ -177,7 +179,7 @@ Public Class NewColorDialog
                 Dim forecolor As Brush = SystemBrushes.WindowText
 
                 ' draw the text postioning them based on bounds and padding.
-                e.Graphics.DrawString(x.Name, Me.Font, forecolor, e.Bounds.X + r.X + r.Width + 2, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                e.Graphics.DrawString(x.Name, Me.Font, forecolor, r.X + r.Width + 2, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
                 ' The focus rectangle is skipped when the NoFocusRect state is set, for example
                 ' under keyboard cues that hide it.
                 If (e.State And DrawItemState.NoFocusRect) = 0 Then
