@@ -131,12 +131,14 @@ Partial Class ScheduleTaskPage
                 ' For a 17 px row the swatch is 12 px tall, from 2 to 14 px below the top. The
                 ' outline drawn next covers one extra pixel.
                 swatch.Height = e.Bounds.Height - 5
-                e.Graphics.FillRectangle(New SolidBrush(item.Color), swatch)
+                Using swatchBrush As New SolidBrush(item.Color)
+                    e.Graphics.FillRectangle(swatchBrush, swatch)
+                End Using
                 e.Graphics.DrawRectangle(SystemPens.WindowText, swatch)
                 textBrush = SystemBrushes.WindowText
                 ' Text is centred vertically: a 17 px row with a 13 px font starts the text 2 px
                 ' down.
-                e.Graphics.DrawString(item.Name, Me.Font, textBrush, CSng(e.Bounds.X + swatch.X + swatch.Width + 5), CSng(e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2))
+                e.Graphics.DrawString(item.Name, Me.Font, textBrush, CSng(swatch.X + swatch.Width + 5), CSng(e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2))
                 If (e.State And DrawItemState.NoFocusRect) = 0 Then
                     e.DrawFocusRectangle()
                 End If
