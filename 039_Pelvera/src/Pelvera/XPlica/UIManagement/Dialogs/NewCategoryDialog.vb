@@ -149,7 +149,9 @@ Public Class NewCategoryDialog
 
                 ' Other is recognised by its display text and gets no colour swatch.
                 If (info.Name <> ResourceMgr.LoadString("Other")) Then
-                    e.Graphics.FillRectangle(New SolidBrush(info.Color), r)
+                    Using swatchBrush As New SolidBrush(info.Color)
+                        e.Graphics.FillRectangle(swatchBrush, r)
+                    End Using
                     e.Graphics.DrawRectangle(System.Drawing.SystemPens.WindowText, r)
                 End If
 
@@ -157,7 +159,7 @@ Public Class NewCategoryDialog
 
                 textBrush = SystemBrushes.WindowText
 
-                e.Graphics.DrawString(info.Name, Me.Font, textBrush, e.Bounds.X + r.X + r.Width + 2, _
+                e.Graphics.DrawString(info.Name, Me.Font, textBrush, r.X + r.Width + 2, _
                 CSng(e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2))
 
                 ' 512 is the DrawItemState.NoFocusRect flag; the focus rectangle is drawn only
