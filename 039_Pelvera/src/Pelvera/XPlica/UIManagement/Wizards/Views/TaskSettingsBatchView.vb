@@ -1721,7 +1721,9 @@ Partial Public Class TaskSettingsBatchView
                 rect.Height = e.Bounds.Height - 5
 
                 'Fill the square with the items color
-                e.Graphics.FillRectangle(New SolidBrush(itemInfo.Color), rect)
+                Using swatchBrush As New SolidBrush(itemInfo.Color)
+                    e.Graphics.FillRectangle(swatchBrush, rect)
+                End Using
 
                 'Draw a black border around the square
                 e.Graphics.DrawRectangle(SystemPens.WindowText, rect)
@@ -1730,7 +1732,7 @@ Partial Public Class TaskSettingsBatchView
                 Dim brush As Brush = SystemBrushes.WindowText
 
                 'Draw the text next to the square
-                e.Graphics.DrawString(itemInfo.Name, Font, brush, e.Bounds.X + rect.X + rect.Width + 5, e.Bounds.Y + ((e.Bounds.Height - Font.Height) / 2))
+                e.Graphics.DrawString(itemInfo.Name, Font, brush, rect.X + rect.Width + 5, e.Bounds.Y + ((e.Bounds.Height - Font.Height) / 2))
 
                 'Draw the focus rectangle if the mouse hovers over an item
                 If (e.State And DrawItemState.NoFocusRect) = 0 Then
