@@ -1516,10 +1516,12 @@ Public Class TaskSettingsView
                 r.Y = e.Bounds.Y + 2
                 r.Width = 15
                 r.Height = e.Bounds.Height() - 5
-                e.Graphics.FillRectangle(New SolidBrush(info.Color), r)
+                Using swatchBrush As New SolidBrush(info.Color)
+                    e.Graphics.FillRectangle(swatchBrush, r)
+                End Using
                 e.Graphics.DrawRectangle(System.Drawing.SystemPens.WindowText, r)
                 Dim myBrush As Brush = System.Drawing.SystemBrushes.WindowText
-                e.Graphics.DrawString(info.Name, Me.Font, myBrush, e.Bounds.X + r.X + r.Width + 5, e.Bounds.Y + ((e.Bounds.Height() - Me.Font.Height()) / 2))
+                e.Graphics.DrawString(info.Name, Me.Font, myBrush, r.X + r.Width + 5, e.Bounds.Y + ((e.Bounds.Height() - Me.Font.Height()) / 2))
 
                 If (e.State & DrawItemState.Focus = 0) Then
                     e.DrawFocusRectangle()
