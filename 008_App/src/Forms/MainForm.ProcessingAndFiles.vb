@@ -381,7 +381,7 @@ Partial Public Class MainForm
                 textBrush = SystemBrushes.WindowText
                 ' The text is centred vertically. For example, a 20-pixel item with a 13-pixel
                 ' font starts 3.5 pixels down, since VB / gives a Double.
-                e.Graphics.DrawString(item.GetName(), Me.Font, textBrush, e.Bounds.X + rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                e.Graphics.DrawString(item.GetName(), Me.Font, textBrush, rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
                 ' The focus rectangle is drawn only when the state does not ask to suppress it.
                 If (e.State And DrawItemState.NoFocusRect) = DrawItemState.None Then
                     e.DrawFocusRectangle()
