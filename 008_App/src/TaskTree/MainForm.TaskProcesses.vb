@@ -380,7 +380,7 @@ Namespace TaskTree
 
                     ' The text is centred vertically. For example, with a bounds height of 20 and
                     ' a font height of 13, the offset is 3.5.
-                    e.Graphics.DrawString(retitem.TaskListName, Me.Font, ptb, e.Bounds.X + rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                    e.Graphics.DrawString(retitem.TaskListName, Me.Font, ptb, rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
                     If (e.State And DrawItemState.NoFocusRect) = 0 Then
                         e.DrawFocusRectangle()
                     End If
