@@ -6,8 +6,7 @@ Namespace ActivityLogExport
         Inherits AppUtilities.DockitIntegratorBase
         ''' <summary>
         ''' Copies the saved settings of sourceTaskName under destinationTaskName, then copies its
-        ''' working files. Errors are logged and not thrown, and the result is True in every case,
-        ''' so the return value does not report success.
+        ''' working files. Errors are logged and not thrown, and the result is then False.
         ''' </summary>
         Public Function CopyTask(ByVal sourceTaskName As String, ByVal destinationTaskName As String, ByVal userName As String, ByVal password As String) As Boolean
 
@@ -75,6 +74,7 @@ Namespace ActivityLogExport
 
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(AppResources.ResourceStrings.CopyTaskLogSource(), AppResources.ResourceStrings.CopyTaskLogMethod(), sourceTaskName, destinationTaskName, userName, ex.Message)
+                Return False
             Finally
                 If (taskTable IsNot Nothing) Then
                     taskTable.Dispose()
