@@ -27,8 +27,7 @@ Public Class TaskOperations
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function CopyTask(ByVal sourceTaskName As String, ByVal destinationTaskName As String, ByVal userName As String, ByVal password As String) As Boolean Implements Contracts.ITaskOperations.CopyTask
-        ' Always returns True, whether the copy ran, was skipped or failed; only the error log
-        ' shows a failure.
+        ' Returns True whether the copy ran or was skipped; a failure is logged and returns False.
         Dim objTaskSettings As App2.TaskSettings2 = Nothing
         'creates the directory and copy all contained files of source to the destination task.
         Dim strDestPath As String
@@ -99,6 +98,7 @@ Public Class TaskOperations
         Catch ex As Exception
             ' The password is not among the logged parameters; keep it out.
             ErrorLog.ActiveErrorLogWriter.WriteToLog(LOG_CONTEXT_NAME, "Error occurred in CopyTask(string sourceTaskName, string destinationTaskName, string userName, string password) method in the SchedulerAPIs class - Parameters: Source Task Name= {0}, Destination Task Name= {1}, User Name={2},ErrorMessage= {3}", New Object() {sourceTaskName, destinationTaskName, userName, ex.Message})
+            Return False
         Finally
             ' Only the TaskSettings2 instance is released here; its three XML members are checked
             ' one by one because any of them may be Nothing.
