@@ -122,10 +122,14 @@ Namespace Pelvera.Office.Application.Text
                                       decryptor, _
                                       CryptoStreamMode.Read)
 
-      ' Padded plaintext is never longer than the ciphertext, so this buffer is large enough. Only
-      ' the bytes actually read are decoded.
+      ' Padded plaintext is never longer than the ciphertext, so this buffer is large enough. Read
+      ' is called until it returns 0, and only the bytes actually read are decoded.
       ReDim plainTextBytes(cipherTextBytes.Length - 1)
-      decryptedByteCount = cryptoStream.Read(plainTextBytes, 0, plainTextBytes.Length)
+      Dim bytesRead As Integer = cryptoStream.Read(plainTextBytes, 0, plainTextBytes.Length)
+      Do While bytesRead > 0
+        decryptedByteCount += bytesRead
+        bytesRead = cryptoStream.Read(plainTextBytes, decryptedByteCount, plainTextBytes.Length - decryptedByteCount)
+      Loop
 
       memoryStream.Close()
       cryptoStream.Close()
