@@ -19,7 +19,7 @@ namespace Pelvera.SharePoint.Core.Xslt
 			{
 				XPathResultType.String,
 				XPathResultType.String
-			}, XPathResultType.Number);
+			}, XPathResultType.Boolean);
 		}
 
 		/// <summary>
