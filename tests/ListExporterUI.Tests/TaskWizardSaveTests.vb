@@ -149,7 +149,7 @@ Public Class TaskWizardSaveTests
                 Assert.True(File.Exists(copyPath))
                 Assert.False(TaskSettings.CreateInstance(copyName, String.Empty).FileOptions.ExportPhysicalFile)
 
-                ' The copy reloaded the tree: the task's row is added again.
+                ' A copy that succeeds reloads the tree; here the copy's Save ends at OLE DB, so the task's row is added again.
                 Try
                     GetType(App.TaskTree.MainForm).GetMethod("LoadTaskBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, New Object() {taskName})
                 Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is ArgumentException
