@@ -141,24 +141,30 @@ Partial Public Class ActivityLogExporter
                 ' just ends each chunk loop early.
                 Do While totlItemsCnt > 0
                     Dim noOfRecords As Integer
-                    ' A full chunk first writes the rows gathered so far under the current
-                    ' sheetName and clears the table. Only then does it read its own 65535 rows.
-                    ' For example, 150,000 counted rows are read as 65,535 + 65,535 + 18,930.
+                    ' Each chunk reads at most 65535 rows. For example, 150,000 counted rows are
+                    ' read as 65,535 + 65,535 + 18,930. From the second chunk on, the chunk read by
+                    ' the previous pass is first written under its sheetName, and the table is
+                    ' cleared back to the caption row.
                     If totlItemsCnt >= 65535 Then
                         noOfRecords = 65535
                         totlItemsCnt = totlItemsCnt - 65535
-                        Pelvera.Windows.Application.Data.OpenXmlManager.Write(activityFilePath, sheetName, dataTable)
-                        dataTable.Rows.Clear()
                         SheetNo = SheetNo + 1
                     Else
                         noOfRecords = Convert.ToInt32(totlItemsCnt)
                         totlItemsCnt = 0
+                        If SheetNo > 0 Then SheetNo = SheetNo + 1
+                    End If
+                    If SheetNo > 1 Then
+                        Dim captions As Object() = dataTable.Rows(0).ItemArray
+                        Pelvera.Windows.Application.Data.OpenXmlManager.Write(activityFilePath, sheetName, dataTable)
+                        dataTable.Rows.Clear()
+                        dataTable.Rows.Add(captions)
                     End If
 
                     ' SheetNo is raised before this name is built, so any chunk that takes the
-                    ' full branch gets a numeric suffix. If SheetNo is 2, the name is the base
-                    ' text followed by "2". A count below 65535 keeps the base text with no
-                    ' suffix.
+                    ' full branch, and a short chunk after it, gets a numeric suffix. If SheetNo
+                    ' is 2, the name is the base text followed by "2". A count below 65535 keeps
+                    ' the base text with no suffix.
                     sheetName = ResourceStrings.ListItemRetrieved() & IIf(SheetNo = 0, "", SheetNo)
 
                     Dim itemcount As Int64 = 0
@@ -372,17 +378,22 @@ Partial Public Class ActivityLogExporter
             Try
                 While totlItemsCnt > 0
                     Dim noOfRecords As Integer
-                    ' Same chunking as the full log export: a full chunk flushes the previous rows
-                    ' and bumps SheetNo before reading 65535 more.
+                    ' Same chunking as the full log export: from the second chunk on, the previous
+                    ' chunk is written first and the table is cleared back to the caption row.
                     If totlItemsCnt >= 65535 Then
                         noOfRecords = 65535
                         totlItemsCnt = totlItemsCnt - 65535
-                        Pelvera.Windows.Application.Data.OpenXmlManager.Write(activityFilePath, sheetName, dataTable)
-                        dataTable.Rows.Clear()
                         SheetNo = SheetNo + 1
                     Else
                         noOfRecords = Convert.ToInt32(totlItemsCnt)
                         totlItemsCnt = 0
+                        If SheetNo > 0 Then SheetNo = SheetNo + 1
+                    End If
+                    If SheetNo > 1 Then
+                        Dim captions As Object() = dataTable.Rows(0).ItemArray
+                        Pelvera.Windows.Application.Data.OpenXmlManager.Write(activityFilePath, sheetName, dataTable)
+                        dataTable.Rows.Clear()
+                        dataTable.Rows.Add(captions)
                     End If
 
                     ' Sheet names here use the ActivityFile text as the base, with the same suffix
@@ -456,9 +467,8 @@ Partial Public Class ActivityLogExporter
                         MessageBox.Show(ProgressNotifier.UpdaterUI, ex.Message, ResourceStrings.GridErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End While
-                ' A count of 1 is only the caption row, so an empty log writes no sheet. After a
-                ' flush has cleared the table, at least two gathered rows are needed for the last
-                ' sheet to be written.
+                ' A count of 1 is only the caption row, so an empty log, or a last chunk that read
+                ' no rows, writes no sheet.
                 If dataTable.Rows.Count > 1 Then
                     OpenXmlManager.Write(activityFilePath, sheetName, dataTable)
                 End If
