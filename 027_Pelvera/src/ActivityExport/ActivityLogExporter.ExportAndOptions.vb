@@ -24,7 +24,7 @@ Partial Public Class ActivityLogExporter
         Dim command As OleDbCommand
         Dim countCommand As OleDbCommand
         Dim sheetName As String
-        ' One table is reused for every page, and its rows are cleared after each full-page write.
+        ' One table is reused for every page; each page write clears it back to the caption row.
         Dim targetDataTable As New DataTable
 
 
@@ -115,19 +115,24 @@ Partial Public Class ActivityLogExporter
                 ' read 65535, 65535 and 18930 rows, leaving totalItems at 84465, 18930 and 0.
                 While totalItems > 0
 
-                    ' The write and clear happen before the page number and sheet name change
-                    ' further down, so the rows gathered so far go out under the name set in the
-                    ' previous pass.
+                    ' From the second pass on, the page read by the previous pass is written under
+                    ' the name set in that pass, before the sheet name changes further down, and
+                    ' the table is cleared back to the caption row.
                     If totalItems >= 65535 Then
                         pageSize = 65535
                         totalItems = totalItems - 65535
-                        OpenXmlManager.Write(targetFileName, sheetName, targetDataTable)
-                        targetDataTable.Rows.Clear()
 
                         currentPageNumber = currentPageNumber + 1
                     Else
                         pageSize = CInt(totalItems)
                         totalItems = 0
+                        If currentPageNumber > 0 Then currentPageNumber = currentPageNumber + 1
+                    End If
+                    If currentPageNumber > 1 Then
+                        Dim captions As Object() = targetDataTable.Rows(0).ItemArray
+                        OpenXmlManager.Write(targetFileName, sheetName, targetDataTable)
+                        targetDataTable.Rows.Clear()
+                        targetDataTable.Rows.Add(captions)
                     End If
 
                     ' IIf returns Object and & turns it into text, so page 0 gives
@@ -370,16 +375,23 @@ Partial Public Class ActivityLogExporter
             Try
                 While totalItems > 0
 
+                    ' From the second pass on, the previous page is written first and the table
+                    ' is cleared back to the caption row.
                     If totalItems >= 65535 Then
                         pageSize = 65535
                         totalItems = totalItems - 65535
-                        OpenXmlManager.Write(targetFileName, sheetName, targetDataTable)
-                        targetDataTable.Rows.Clear()
 
                         currentPageNumber = currentPageNumber + 1
                     Else
                         pageSize = CInt(totalItems)
                         totalItems = 0
+                        If currentPageNumber > 0 Then currentPageNumber = currentPageNumber + 1
+                    End If
+                    If currentPageNumber > 1 Then
+                        Dim captions As Object() = targetDataTable.Rows(0).ItemArray
+                        OpenXmlManager.Write(targetFileName, sheetName, targetDataTable)
+                        targetDataTable.Rows.Clear()
+                        targetDataTable.Rows.Add(captions)
                     End If
 
                     ' Page 0 gives LOG_SHEET_NAME alone, and page 2 gives that name followed by
