@@ -139,24 +139,31 @@ Namespace Pelvera.XPlica.UIManagement
                     table.Rows.Add(row)
                     Try
 
-                        ' totalCount only controls how many sheets are written. Example: 70000
-                        ' counted rows runs the loop twice. The first pass leaves 4465, and the
-                        ' second pass sets it to 0.
+                        ' totalCount holds the rows left after this pass's page. Example: 70000
+                        ' counted rows runs the loop twice. The first pass leaves 4465 and reads
+                        ' 65535 rows, and the second pass sets it to 0 and reads the rest. From the
+                        ' second pass on, the previous page is written first and the table is
+                        ' cleared back to the header row.
                         While totalCount > 0
                             If totalCount >= 65535 Then
                                 totalCount -= 65535
-                                OpenXmlManager.Write(FileName, connectionPassword, table)
-                                table.Rows.Clear()
                                 pageCount = pageCount + 1
                             Else
                                 totalCount = 0
+                                If pageCount > 0 Then pageCount = pageCount + 1
+                            End If
+                            If pageCount > 1 Then
+                                Dim captions As Object() = table.Rows(0).ItemArray
+                                OpenXmlManager.Write(FileName, connectionPassword, table)
+                                table.Rows.Clear()
+                                table.Rows.Add(captions)
                             End If
 
 
-                            ' After the first page, each later sheet name gets the page number as
-                            ' a suffix. Example: 70000 rows gives one unsuffixed name and then a
-                            ' name ending in "1". From here on this variable holds the sheet name
-                            ' passed to Write.
+                            ' A log below 65535 rows gets the unsuffixed name. A longer log's
+                            ' sheet names get the page number as a suffix, from 1. Example: 70000
+                            ' rows gives names ending in "1" and "2". From here on this variable
+                            ' holds the sheet name passed to Write.
                             connectionPassword = LanguageResource.ErrorLog_NewSheet & IIf(pageCount = 0, "", pageCount)
 
                             ' Errors on one page show a message, and the outer loop goes on to the
@@ -164,10 +171,10 @@ Namespace Pelvera.XPlica.UIManagement
                             Try
                                 processStatusUpdater.CanCancel = True
                                 If recordCount > 0 And activityReader IsNot Nothing Then
-                                    ' The limit is recordCount, not 65535, so one pass can read
-                                    ' every remaining row. Read runs before the cancel flag is
+                                    ' The limit is the end of this pass's page, recordCount less
+                                    ' the rows left after it. Read runs before the cancel flag is
                                     ' checked, so a cancel uses up one more row without adding it.
-                                    While processedCount < recordCount AndAlso activityReader.Read() AndAlso Not _cancelLoad
+                                    While processedCount < recordCount - totalCount AndAlso activityReader.Read() AndAlso Not _cancelLoad
 
                                         row = table.NewRow()
                                         Dim sizeValue As Double = 0
@@ -357,11 +364,16 @@ Namespace Pelvera.XPlica.UIManagement
                         While totalCount > 0
                             If totalCount >= 65535 Then
                                 totalCount -= 65535
-                                OpenXmlManager.Write(FileName, connectionPassword, table)
-                                table.Rows.Clear()
                                 pageCount = pageCount + 1
                             Else
                                 totalCount = 0
+                                If pageCount > 0 Then pageCount = pageCount + 1
+                            End If
+                            If pageCount > 1 Then
+                                Dim captions As Object() = table.Rows(0).ItemArray
+                                OpenXmlManager.Write(FileName, connectionPassword, table)
+                                table.Rows.Clear()
+                                table.Rows.Add(captions)
                             End If
 
                             ' The instance export uses its own sheet-name resource. The
@@ -373,9 +385,9 @@ Namespace Pelvera.XPlica.UIManagement
 
                                 If recordCount > 0 And activityReader IsNot Nothing Then
 
-                                    ' Stops at recordCount, at the end of the reader, or on
-                                    ' cancel. Read runs before _cancelLoad is checked.
-                                    While processedCount < recordCount AndAlso activityReader.Read AndAlso Not _cancelLoad
+                                    ' Stops at the end of this pass's page, at the end of the
+                                    ' reader, or on cancel. Read runs before _cancelLoad is checked.
+                                    While processedCount < recordCount - totalCount AndAlso activityReader.Read AndAlso Not _cancelLoad
                                         row = table.NewRow()
                                         Dim sizeValue As Double = 0
                                         Dim transferredSize As Double = 0
