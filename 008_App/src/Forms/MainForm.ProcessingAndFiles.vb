@@ -335,8 +335,9 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ShowOptionsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim frmOptions As New OptionsForm
-        frmOptions.ShowDialog()
+        Using frmOptions As New OptionsForm
+            frmOptions.ShowDialog()
+        End Using
     End Sub
 
     Private Sub ShowReportDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -373,12 +374,14 @@ Partial Public Class MainForm
                 rect.Width = 15
                 ' For example, an 18-pixel item gets a 15x13 swatch with a 2-pixel inset.
                 rect.Height = e.Bounds.Height - 5
-                e.Graphics.FillRectangle(New SolidBrush(item.GetColor()), rect)
+                Using swatchBrush As New SolidBrush(item.GetColor())
+                    e.Graphics.FillRectangle(swatchBrush, rect)
+                End Using
                 e.Graphics.DrawRectangle(SystemPens.WindowText, rect)
                 textBrush = SystemBrushes.WindowText
                 ' The text is centred vertically. For example, a 20-pixel item with a 13-pixel
                 ' font starts 3.5 pixels down, since VB / gives a Double.
-                e.Graphics.DrawString(item.GetName(), Me.Font, textBrush, e.Bounds.X + rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                e.Graphics.DrawString(item.GetName(), Me.Font, textBrush, rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
                 ' The focus rectangle is drawn only when the state does not ask to suppress it.
                 If (e.State And DrawItemState.NoFocusRect) = DrawItemState.None Then
                     e.DrawFocusRectangle()

@@ -171,6 +171,7 @@ Partial Public Class MainForm
         _elapsedTime = ""
         _remarks = ""
         _activityLogPath = ""
+        _sourceDomainUserName = ""
         _unread = True
         _unlock = False
 
@@ -275,6 +276,7 @@ Partial Public Class MainForm
     Public Sub LoadActivityLogViewerDialog(ByVal controller As IActivityLogController, ByVal viewer As IActivityLogViewer)
         Dim viewerForm As New ActivityLogViewerForm(controller, viewer)
         viewerForm.ShowDialog(Me)
+        viewerForm.Dispose()
         viewerForm = Nothing
     End Sub
 
@@ -439,7 +441,7 @@ Partial Public Class MainForm
                             Dim itemName As String
                             Dim itemColor As System.Drawing.Color = Nothing
                             ' A missing attribute or an unparseable color throws here. The catch
-                            ' logs it, entries already added stay, and the default entry is not
+                            ' logs it, entries already added stay, and the default entry is still
                             ' reselected.
                             itemName = node.Attributes(StringTable.NameAttribute).Value
                             Dim converter As New ColorConverter()
@@ -452,6 +454,9 @@ Partial Public Class MainForm
                 End Using
             End If
 
+        Catch ex As Exception
+            ErrorLogHost.Instance().WriteToLog(StringTable.LogSource, StringTable.LoadColorOptionsError, ex.Message)
+        Finally
             For Each item As Object In Me.ColorComboBox.Items
                 Dim itemOption As ColorOption = item
                 If itemOption.Caption = StringTable.DefaultColorName Then
@@ -462,8 +467,6 @@ Partial Public Class MainForm
 
             Me.loadingColors = True
 
-        Catch ex As Exception
-            ErrorLogHost.Instance().WriteToLog(StringTable.LogSource, StringTable.LoadColorOptionsError, ex.Message)
         End Try
     End Sub
 

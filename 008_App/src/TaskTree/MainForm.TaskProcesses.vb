@@ -333,8 +333,9 @@ Namespace TaskTree
         End Sub
 
         Private Sub ShowAboutDialog(ByVal sender As Object, ByVal e As EventArgs)
-            Dim aboutForm As App.Dialogs.LicenseInfoForm = New App.Dialogs.LicenseInfoForm()
-            aboutForm.ShowDialog()
+            Using aboutForm As App.Dialogs.LicenseInfoForm = New App.Dialogs.LicenseInfoForm()
+                aboutForm.ShowDialog()
+            End Using
         End Sub
 
         Private Sub ShowSettingsDialog(ByVal sender As Object, ByVal e As EventArgs)
@@ -370,14 +371,16 @@ Namespace TaskTree
 
                     rect.Width = 15
                     rect.Height = e.Bounds.Height - 5
-                    e.Graphics.FillRectangle(New SolidBrush(retitem.DelimiterColor), rect)
+                    Using delimiterBrush As New SolidBrush(retitem.DelimiterColor)
+                        e.Graphics.FillRectangle(delimiterBrush, rect)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, rect)
 
                     Dim ptb As Brush = SystemBrushes.WindowText
 
                     ' The text is centred vertically. For example, with a bounds height of 20 and
                     ' a font height of 13, the offset is 3.5.
-                    e.Graphics.DrawString(retitem.TaskListName, Me.Font, ptb, e.Bounds.X + rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
+                    e.Graphics.DrawString(retitem.TaskListName, Me.Font, ptb, rect.X + rect.Width + 5, e.Bounds.Y + (e.Bounds.Height - Me.Font.Height) / 2)
                     If (e.State And DrawItemState.NoFocusRect) = 0 Then
                         e.DrawFocusRectangle()
                     End If

@@ -223,6 +223,7 @@ Namespace TaskTree
             mElapsedTime = ""
             mRemarks = ""
             mActivityLogPath = ""
+            mSourceDomainUserName = ""
             mUnread = True
             mUnlock = False
             ' Callers such as SelectHistoryRow check the upper bound first. The fields are reset
@@ -317,6 +318,7 @@ Namespace TaskTree
             ' The viewer is modal and owned by this form, so it stays on top and blocks the main
             ' window until closed.
             activityLogViewerDialog.ShowDialog(Me)
+            activityLogViewerDialog.Dispose()
         End Sub
 
 #End Region
@@ -472,6 +474,9 @@ Namespace TaskTree
                         End If
                     End Using
                 End If
+            Catch ex As Exception
+                Logger.Instance.WriteToLog(ResourceStrings.LogModuleName, ResourceStrings.LoadCategoriesError, ex.Message)
+            Finally
                 For Each categoryEntry As Object In cbTaskListCategory.Items
                     If CType(categoryEntry, CategoryItem).CategoryName = ResourceStrings.AllCategories Then
                         cbTaskListCategory.SelectedItem = categoryEntry
@@ -479,8 +484,6 @@ Namespace TaskTree
                     End If
                 Next
                 categoryFilterEnabled = True
-            Catch ex As Exception
-                Logger.Instance.WriteToLog(ResourceStrings.LogModuleName, ResourceStrings.LoadCategoriesError, ex.Message)
             End Try
         End Sub
 

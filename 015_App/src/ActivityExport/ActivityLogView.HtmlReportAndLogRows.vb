@@ -142,10 +142,15 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         For Each keyValueName As KeyValuePair(Of String, String) In _columnNames
             ' Rows are numbered from 0 in enumeration order, so three settings get indexes 0, 1
             ' and 2.
-            activityFileHtml.AppendLine(StringResources.cos() & count & StringResources.cot() & keyValueName.Key & StringResources.cou() & keyValueName.Value & StringResources.cov())
+            activityFileHtml.AppendLine(StringResources.cos() & count & StringResources.cot() & HtmlText(keyValueName.Key) & StringResources.cou() & HtmlText(keyValueName.Value) & StringResources.cov())
             count += 1
         Next
     End Sub
+
+    Private Shared Function HtmlText(ByVal value As String) As String
+        If value Is Nothing Then Return String.Empty
+        Return value.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;").Replace("'", "&#39;")
+    End Function
 
     Private Sub WriteSectionStart()
         activityFileHtml.AppendLine(StringResources.cor())
@@ -166,7 +171,9 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
     ''' settings summary into euMNK.
     ''' </summary>
     Private Sub LoadActivityLog()
-        Dim activityInfocDBConnection As OleDbConnection
+        Dim activityInfocDBConnection As OleDbConnection = Nothing
+        Dim cmdCount As OleDbCommand = Nothing
+        Dim dataReader As OleDbDataReader = Nothing
         Dim connectionString As StringBuilder
         Dim noSplitterColumnsCount As Long = 0
         Dim iCmd As OleDbCommand = Nothing
@@ -180,7 +187,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             activityInfocDBConnection.Open()
 
             Dim totalCount As Long = 0
-            Dim cmdCount = New OleDbCommand()
+            cmdCount = New OleDbCommand()
             cmdCount.Connection = activityInfocDBConnection
             cmdCount.CommandText = StringResources.cok()
             ' ExecuteScalar returns Nothing for an empty result, and Convert.ToInt64 turns that
@@ -191,7 +198,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             noSplitterColumnsCount = Convert.ToInt64(cmdCount.ExecuteScalar)
 
             iCmd = New OleDbCommand(StringResources.com(), activityInfocDBConnection)
-            Dim dataReader As OleDbDataReader = iCmd.ExecuteReader()
+            dataReader = iCmd.ExecuteReader()
 
             ' When the second count is zero, the reader is not consumed and a fixed page is shown
             ' instead of the summary.
@@ -204,8 +211,19 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         Catch ex As Exception
             Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.coo(), ex.Message)
         Finally
+            If Not dataReader Is Nothing Then
+                dataReader.Close()
+            End If
+            If Not cmdCount Is Nothing Then
+                cmdCount.Dispose()
+            End If
             If Not iCmd Is Nothing Then
+                iCmd.Dispose()
                 iCmd = Nothing
+            End If
+            If Not activityInfocDBConnection Is Nothing Then
+                activityInfocDBConnection.Close()
+                activityInfocDBConnection.Dispose()
             End If
         End Try
     End Sub
@@ -234,11 +252,13 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 ' the reader runs out.
                 While rowCount < totalCount AndAlso dataReader.Read
                     Try
-                        ' A DBNull type leaves typeOfCol at the previous row's value. Text that is
+                        ' A DBNull type sets typeOfCol to 0. Text that is
                         ' not an integer sets it to 0 through TryParse. Only negative types are
                         ' collected.
                         If Not dataReader(StringResources.coc()) Is DBNull.Value Then
                             Integer.TryParse(CStr(dataReader(StringResources.coc())), typeOfCol)
+                        Else
+                            typeOfCol = 0
                         End If
                         If typeOfCol < 0 Then
                             ' IIf evaluates both arms; cdb is preferred and ccy is the fallback.
@@ -818,6 +838,13 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                         End If
                         Me.dbConnection.Dispose()
                         Me.dbConnection = Nothing
+                    End If
+                    If Not (Me.olcon Is Nothing) Then
+                        If Me.olcon.State <> ConnectionState.Closed Then
+                            Me.olcon.Close()
+                        End If
+                        Me.olcon.Dispose()
+                        Me.olcon = Nothing
                     End If
                     If Not (Me.dataAdapter Is Nothing) Then
                         Me.dataAdapter.Dispose()

@@ -254,6 +254,7 @@ Public Class SiteCredentialsPage
             End If
         Catch ex As Exception
             LogManager.Instance().WriteToLog(SPListX.Export, ProvideDetailValidateError, ex.Message)
+            Return False
         End Try
         Return True
 
@@ -328,6 +329,7 @@ Public Class SiteCredentialsPage
 
         Dim f As New SearchResultsUI.ConnectionDialog
         f.ShowDialog(Me)
+        f.Dispose()
 
         ' The name is read before PopulateProfileComboBox clears the items, so it can be
         ' reselected afterwards.

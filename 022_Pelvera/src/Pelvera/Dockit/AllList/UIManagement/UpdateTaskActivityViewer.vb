@@ -1246,6 +1246,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                             Finally
                                 loader.OnEndPage()
                             End Try
+                            If processStatusUpdater.IsCancelRequested Then
+                                Exit Do
+                            End If
                         Loop
                     Else
                         Do While actualRowCount < totalRowCount AndAlso dataReader.Read
@@ -1364,6 +1367,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                         Finally
                             loader.OnEndPage()
                         End Try
+                        If processStatusUpdater.IsCancelRequested Then
+                            Exit Do
+                        End If
                     Loop
                 Else
                     ' Shown when the file failed to open or nothing was ignored.
@@ -1746,6 +1752,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     exportItemsDialog.UpdateItemsMode = True
                     exportItemsDialog.IsUpdateMode = True
                     exportItemsDialog.ShowDialog(_settingsActivityView.View.ParentForm)
+                    exportItemsDialog.Dispose()
 
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideCopyListDataResultLink OrElse e.Url.AbsolutePath = GuideResourceFiles.GuideCopyListItemFilesResultLink Then
                     e.Cancel = True
@@ -1761,6 +1768,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     exportItemsDialog.UpdateItemsMode = True
                     exportItemsDialog.IsUpdateMode = False
                     exportItemsDialog.ShowDialog(_settingsActivityView.View.ParentForm)
+                    exportItemsDialog.Dispose()
 
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideLibrarySetupLink OrElse e.Url.AbsolutePath = GuideResourceFiles.GuideMetadataFileLink Then
                     e.Cancel = True
@@ -1780,6 +1788,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     Else
                         MessageBox.Show(String.Format(GuideResourceFiles.MetadataFileNotFound, updateTaskSettings.Lookup.MetadataFile), DataCaptions.MetaDataFile, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If
+                    importMetadataDiaLog.Dispose()
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideFileBatchLink OrElse e.Url.AbsolutePath = GuideResourceFiles.OnDemandFilebatchLink Then
                     e.Cancel = True
                     Dim importMetadataDiaLog As New DataFileViewerDialog
@@ -1798,6 +1807,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     Else
                         MessageBox.Show(String.Format(GuideResourceFiles.MetadataFileNotFound, updateTaskSettings.BatchOptions.BatchFileName), DataCaptions.FileBatchFileTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If
+                    importMetadataDiaLog.Dispose()
 
                 ElseIf e.Url.AbsolutePath = GuideResourceFiles.GuideWebSsoLink Then
                     e.Cancel = True
@@ -1953,6 +1963,8 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Dim isTaskCompleted As Boolean = False
             Dim taskStatisticsDataTable As New DataTable
             Try
+                taskStatisticsDataTable.Columns.Add(DataCaptions.CountName)
+                taskStatisticsDataTable.Columns.Add(DataCaptions.CountValue)
 
                 Try
                     updateRunner = New TaskRunnerCore("", "", Nothing, SPAuthenticationMode.Claims, Nothing)
@@ -2070,8 +2082,6 @@ Namespace Pelvera.Dockit.AllList.UIManagement
 
                             processStatusUpdater.OnProcessStatusUpdate(FrameworkStringResources.SavingFileResult, 0)
 
-                            taskStatisticsDataTable.Columns.Add(DataCaptions.CountName)
-                            taskStatisticsDataTable.Columns.Add(DataCaptions.CountValue)
                             taskStatisticsDataTable.NewRow()
                             taskStatisticsDataTable.Rows.Add(DataCaptions.TaskStatistics)
                             ' A row holding the column names is added as data after the title row,
@@ -2311,15 +2321,20 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     If totalRowCount >= 65535 Then
                         totalFileSheets = 65535
                         totalRowCount = totalRowCount - 65535
-                        OpenXmlManager.Write(FileName, fileSheetName, result)
-                        result.Rows.Clear()
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                        End If
                         fileSheetIndex = fileSheetIndex + 1
                     Else
                         totalFileSheets = CInt(totalRowCount)
                         totalRowCount = 0
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                            fileSheetIndex = fileSheetIndex + 1
+                        End If
                     End If
-                    ' The first sheet has the bare name. From the second sheet on, the index is
-                    ' appended, so index 2 gives the base name followed by 2.
+                    ' A log that fits one sheet gets the bare name. A longer log's sheets are numbered
+                    ' from 1, so its second sheet gets the base name followed by 2.
                     fileSheetName = TabCaptions.UpdateTaskErrorActivityDetails & IIf(fileSheetIndex = 0, String.Empty, fileSheetIndex)
                     processStatusUpdater.MarqueeStyle = True
                     Dim i As Long = 0
@@ -2463,12 +2478,17 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     If totalRowCount >= 65535 Then
                         totalFileSheets = 65535
                         totalRowCount = totalRowCount - 65535
-                        OpenXmlManager.Write(FileName, fileSheetName, result)
-                        result.Rows.Clear()
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                        End If
                         fileSheetIndex = fileSheetIndex + 1
                     Else
                         totalFileSheets = CInt(totalRowCount)
                         totalRowCount = 0
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                            fileSheetIndex = fileSheetIndex + 1
+                        End If
                     End If
                     fileSheetName = TaskActivityDetailsIgnoredSheetName & IIf(fileSheetIndex = 0, String.Empty, fileSheetIndex)
                     processStatusUpdater.MarqueeStyle = True
@@ -2542,7 +2562,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Dim dataReader As OleDbDataReader = Nothing
             Dim fileSheetName As String = Nothing
             Dim processStarted As Boolean = False
-            Dim activityFileConnection As OleDbConnection
+            Dim activityFileConnection As OleDbConnection = Nothing
             Dim totalNumberOfErrorMessages As Long
             Dim totalNumberOfWarningMessages As Long
             Dim totalNumberOfIgnoredMessages As Long
@@ -2673,12 +2693,17 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     If totalRowCount >= 65535 Then
                         totalFileSheets = 65535
                         totalRowCount = totalRowCount - 65535
-                        OpenXmlManager.Write(FileName, fileSheetName, result)
-                        result.Rows.Clear()
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                        End If
                         fileSheetIndex = fileSheetIndex + 1
                     Else
                         totalFileSheets = CInt(totalRowCount)
                         totalRowCount = 0
+                        If fileSheetIndex > 0 Then
+                            WritePageSheet(FileName, fileSheetName, result)
+                            fileSheetIndex = fileSheetIndex + 1
+                        End If
                     End If
                     fileSheetName = TaskDetailedSheetName & IIf(fileSheetIndex = 0, String.Empty, fileSheetIndex)
                     processStatusUpdater.MarqueeStyle = True
@@ -2719,18 +2744,42 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                 Loop
 
 
-                ' The table is written once, under TaskActivityDetailsSheetName, after all passes.
+                ' The last page is written under TaskActivityDetailsSheetName, after all passes.
                 OpenXmlManager.Write(FileName, TaskActivityDetailsSheetName, result)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskActivityViewer.myAssemblyName, SaveErrorOccured, TaskResults, ex.Message)
+                MessageBox.Show(processStatusUpdater.UpdaterUI, ex.Message, ResultWriteErrorCaption, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 If result IsNot Nothing Then
                     result.Dispose()
                     result = Nothing
                 End If
+                If dataReader IsNot Nothing Then
+                    If Not dataReader.IsClosed Then
+                        dataReader.Close()
+                    End If
+                    dataReader = Nothing
+                End If
+                If activityFileConnection IsNot Nothing Then
+                    If activityFileConnection.State <> ConnectionState.Closed Then
+                        activityFileConnection.Close()
+                    End If
+                    activityFileConnection.Dispose()
+                    activityFileConnection = Nothing
+                End If
             End Try
         End Sub
 
+
+        ''' <summary>
+        ''' Writes a full page of a log to its sheet and starts the next page with the caption row.
+        ''' </summary>
+        Private Sub WritePageSheet(ByVal FileName As String, ByVal sheetName As String, ByVal table As DataTable)
+            Dim captions As Object() = table.Rows(0).ItemArray
+            OpenXmlManager.Write(FileName, sheetName, table)
+            table.Rows.Clear()
+            table.Rows.Add(captions)
+        End Sub
 
         ''' <summary>
         ''' Runs one statement on its own connection to create a sheet. On failure it logs and shows
