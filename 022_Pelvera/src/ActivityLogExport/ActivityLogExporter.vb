@@ -150,6 +150,7 @@ Partial Public Class ActivityLogExporter
         ' The Summary page is registered only when the task type string equals the ExportReqs
         ' resource string exactly.
         If (TaskType = ResourceStrings.ExportReqs()) Then
+            bnlSummary = New HorizantalScrollListView(ResourceStrings.Summary())
             _subPageViewCollection.Add(bnlSummary)
         End If
         _subPageViewCollection.Add(bnlResultFilter)
@@ -190,6 +191,7 @@ Partial Public Class ActivityLogExporter
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                 ComHandles.ApplyGridStyle(grid)
                 grid.BackgroundColor = Color.FromKnownColor(KnownColor.Window)
+                ComHandles.LockWindowUpdate(IntPtr.Zero)
 
             Case ResourceStrings.Summary()
                 grid = CType(bnlSummary.ContentView, DataGridView)
@@ -398,14 +400,15 @@ Partial Public Class ActivityLogExporter
             browser.DocumentText = ResourceStrings.ErrorPrefix() & ex.Message & ResourceStrings.ParagraphEnd()
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ErrorLogModuleName(), ResourceStrings.ErrorLogCategoryName(), ex)
         Finally
-            While Not browser.IsBusy
-
-                If objStream IsNot Nothing Then
-                    objStream.Close()
-                    objStream.Dispose()
-                    objStream = Nothing
-                End If
+            While browser IsNot Nothing AndAlso browser.IsBusy
+                System.Windows.Forms.Application.DoEvents()
             End While
+
+            If objStream IsNot Nothing Then
+                objStream.Close()
+                objStream.Dispose()
+                objStream = Nothing
+            End If
         End Try
 
     End Sub
