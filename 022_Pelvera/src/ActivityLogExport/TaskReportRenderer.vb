@@ -376,6 +376,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     End Sub
 
     Private Sub WriteLevelOptions(ByVal objTasksettings As TaskSettings)
+        Dim bHead As Boolean = False
         Try
             ' Level options are skipped for Move and OnlyUpdate actions.
             If objTasksettings.GetActionType() <> BaseActionType.Move AndAlso objTasksettings.GetActionType() <> BaseActionType.OnlyUpdate Then
@@ -384,6 +385,8 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 WriteSectionTitle(FormulaStrings.cla())
 
                 StartPropertyTable()
+
+                bHead = True
 
                 If objTasksettings.FolderOptions.ProcessTopLevelOnly Then
                     WriteProperty(FormulaStrings.clb(), FormulaStrings.clc())
@@ -400,15 +403,18 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cjo(), FormulaStrings.clh(), ex.Message)
         Finally
-            EndPropertyTable()
+            If bHead Then
+                EndPropertyTable()
 
-            EndSection()
+                EndSection()
+            End If
         End Try
     End Sub
 
     Private Sub WriteUpdateRules(ByVal objTasksettings As TaskSettings)
         Dim objMetadataRuleSettings As MetadataRuleSettings
         Dim objMetadataRules As List(Of UpdateRules)
+        Dim bHead As Boolean = False
 
         Try
             ' The section is skipped when no update rule settings exist, or when the action type
@@ -422,6 +428,8 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 WriteSectionTitle(FormulaStrings.ckq())
 
                 StartPropertyTable()
+
+                bHead = True
 
                 If objMetadataRuleSettings.ApplyImportCondition Then
                     WriteProperty(FormulaStrings.ckr(), FormulaStrings.eks())
@@ -449,15 +457,18 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.ckx(), FormulaStrings.ckz(), ex.Message)
         Finally
-            EndPropertyTable()
+            If bHead Then
+                EndPropertyTable()
 
-            EndSection()
+                EndSection()
+            End If
         End Try
     End Sub
 
     Private Sub WriteDeleteRules(ByVal objTasksettings As TaskSettings)
         Dim objDeleteRules As List(Of DeleteRules)
         Dim objMetadataRuleSettings As DeleteRuleSettings
+        Dim bHead As Boolean = False
 
         Try
             ' Delete rules are skipped for Copy and Upload actions, as well as when no delete rule
@@ -471,6 +482,8 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 WriteSectionTitle(FormulaStrings.ckq())
 
                 StartPropertyTable()
+
+                bHead = True
 
                 If objMetadataRuleSettings.ApplyImportCondition Then
                     WriteProperty(FormulaStrings.ckr(), FormulaStrings.eks())
@@ -494,9 +507,11 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.ckx(), FormulaStrings.cky(), ex.Message)
         Finally
-            EndPropertyTable()
+            If bHead Then
+                EndPropertyTable()
 
-            EndSection()
+                EndSection()
+            End If
         End Try
     End Sub
 
@@ -505,6 +520,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Dim sMixedNotification As String = ""
         Dim sAttributeManagement As String = ""
         sStandardNotification = ""
+        Dim bHead As Boolean = False
 
         Try
             ' Only Upload actions with StandardActionOption set get an item-action text. In every
@@ -515,6 +531,8 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 WriteSectionTitle(FormulaStrings.cke())
 
                 StartPropertyTable()
+
+                bHead = True
 
                 If objTasksettings.GetActionType() = BaseActionType.Upload Then
                     If objTasksettings.Metadata.StandardActionOption Then
@@ -538,9 +556,11 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.cjo(), FormulaStrings.ckp(), ex.Message)
         Finally
-            EndPropertyTable()
+            If bHead Then
+                EndPropertyTable()
 
-            EndSection()
+                EndSection()
+            End If
         End Try
     End Sub
 
