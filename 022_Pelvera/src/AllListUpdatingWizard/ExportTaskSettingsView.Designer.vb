@@ -450,7 +450,7 @@ Partial Class ExportTaskSettingsView
         'cmbDayOfWeek
         '
         Me.cmbDayOfWeek.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbDayOfWeek.Items.AddRange(New Object() {"Sunday", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Day"})
+        Me.cmbDayOfWeek.Items.AddRange(New Object() {"Sunday", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Day"})
         Me.cmbDayOfWeek.Location = New System.Drawing.Point(172, 44)
         Me.cmbDayOfWeek.Name = "cmbDayOfWeek"
         Me.cmbDayOfWeek.Size = New System.Drawing.Size(116, 21)
