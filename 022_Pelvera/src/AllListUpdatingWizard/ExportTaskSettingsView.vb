@@ -272,7 +272,7 @@ Partial Public Class ExportTaskSettingsView
         ' Any context other than Interactive needs both a profile name and a password.
         If (Me.mTaskSettings.DestinationSite.UserContextType <> SiteCredentialType.Interactive) Then
 
-            Dim profileName As String = Me.InteractiveProfileList.Text.Trim()
+            Dim profileName As String = If(Me.optCreateSchedule.Checked, Me.ProfileList.Text.Trim(), Me.InteractiveProfileList.Text.Trim())
             If String.IsNullOrEmpty(profileName) Then
                 MessageBox.Show(My.Resources.Profilevalidation, Usage.Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
@@ -412,7 +412,7 @@ Partial Public Class ExportTaskSettingsView
                             If String.Compare("***", Me.PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
                                 CredentialHelpers.CredentialStore.Update(profileName, Password)
                             End If
-                        Else
+                        ElseIf String.Compare("***", Me.PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
                             CredentialHelpers.CredentialStore.Save(profileName, Password)
                         End If
 
