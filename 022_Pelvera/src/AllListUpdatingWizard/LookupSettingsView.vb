@@ -104,6 +104,7 @@ Partial Public Class LookupSettingsView
     Private Sub btnManageTemplates_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnManageTemplates.Click
         Dim ObjTemplateManagerDialog As New PipeServices.TemplateManagerDialog(True)
         CType(ObjTemplateManagerDialog, Form).ShowDialog(CType(Me, IWin32Window))
+        CType(ObjTemplateManagerDialog, Form).Dispose()
         ' The lists are rebuilt because templates may have been added or removed in the dialog.
         ' Afterwards the column list sits on the create-new entry and the user and domain lists on
         ' no mapping. The earlier choices are not restored.
@@ -230,8 +231,9 @@ Partial Public Class LookupSettingsView
     Public Overrides Sub Save()
         Try
             Dim sSelected As String
-            ' If no column template is selected, this throws. The catch logs it, and the user,
-            ' domain and metadata settings below keep their previous values.
+            ' If no column template is selected, the column settings keep their previous values,
+            ' and the user, domain and metadata settings below are still stored.
+            If cbocolumnMapping.SelectedItem IsNot Nothing Then
             sSelected = cbocolumnMapping.SelectedItem.ToString()
             ' The comparison ignores case, but the resource text itself is stored, so the stored
             ' name matches the entry Load looks for.
@@ -242,6 +244,7 @@ Partial Public Class LookupSettingsView
                 _TaskSettings.Lookup.MappingOption = MappingOptions.Existing
                 _TaskSettings.Lookup.TemplateName = sSelected
 
+            End If
             End If
             IndexCusrsor = cboUserMapping.SelectedIndex
             ' Index 0 is always the no-mapping entry, because it is added first when the list is
