@@ -169,7 +169,7 @@ Public Class MetadataImportView
 
                 Me.cmdClear.Enabled = True
                 Me.StatusLabel.Text = ""
-                If txtFileName.Text = "" Then
+                If txtFileName.Text <> "" Then
                     LoadMetadata()
                 End If
             End If
@@ -855,7 +855,7 @@ Public Class MetadataImportView
                 If Not Directory.Exists(AppPaths.SampleFilesPath) Then
                     Directory.CreateDirectory(AppPaths.SampleFilesPath)
                 End If
-                _fileStream = New FileStream(AppPaths.SampleFilesPath & ResourceStrings.bsq(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                _fileStream = New FileStream(AppPaths.SampleFilesPath & ResourceStrings.bsq(), FileMode.Create, FileAccess.ReadWrite)
                 _streamReader = New StreamReader(_resource)
                 strContent = _streamReader.ReadToEnd
                 _streamWriter = New StreamWriter(_fileStream)
@@ -898,7 +898,7 @@ Public Class MetadataImportView
                 If Not Directory.Exists(AppPaths.SampleFilesPath) Then
                     Directory.CreateDirectory(AppPaths.SampleFilesPath)
                 End If
-                _fileStream = New FileStream(AppPaths.SampleFilesPath & ResourceStrings.bsp(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                _fileStream = New FileStream(AppPaths.SampleFilesPath & ResourceStrings.bsp(), FileMode.Create, FileAccess.ReadWrite)
 
                 _fileWriter = New BinaryWriter(_fileStream)
                 If Not _fileWriter Is Nothing Then
