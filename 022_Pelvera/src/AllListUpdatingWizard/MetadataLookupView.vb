@@ -185,6 +185,7 @@ Public Class MetadataLookupView
         previewDialog.RowCount = _rowCount
         previewDialog.DataFilePageReader = _taskSettings.Lookup
         previewDialog.ShowDialog()
+        previewDialog.Dispose()
         previewDialog = Nothing
         Me.FindForm().Refresh()
     End Sub
@@ -209,9 +210,9 @@ Public Class MetadataLookupView
             ' list.
             txtFileName.Text = _taskSettings.Lookup.MetadataFile
             If _taskSettings.Lookup.MetadataSheet <> "" AndAlso cboSheetName.Items.Count > 0 Then
-                ' FindString is a prefix match. A match at index 0 and no match both end on the
-                ' first sheet.
-                If cboSheetName.FindString(_taskSettings.Lookup.MetadataSheet) > 0 Then
+                ' FindStringExact matches the whole name. A match at index 0 and no match both end
+                ' on the first sheet.
+                If cboSheetName.FindStringExact(_taskSettings.Lookup.MetadataSheet) > 0 Then
                     cboSheetName.Text = _taskSettings.Lookup.MetadataSheet
                 Else
                     cboSheetName.SelectedIndex = 0
@@ -222,7 +223,7 @@ Public Class MetadataLookupView
                 LoadMetadata()
             End If
             ' Panel visibility follows the action type: Add hides the action column, Delete shows
-            ' only it, and Mixed shows all. Save reads these Visible flags to choose the action
+            ' only the reference column, and Mixed shows all. Save reads these Visible flags to choose the action
             ' settings, so changing them changes what is saved.
             If CType(_taskSettings, Pelvera.DocKIT.AllList.TaskBase).GetActionType() = Pelvera.DocKIT.AllList.BaseActionType.Add Then
                 AllowFillinPanel.Visible = True
@@ -235,8 +236,8 @@ Public Class MetadataLookupView
                 AllowFillinPanel.Visible = False
                 DateTimePanel.Visible = False
                 AttachmentPanel.Visible = False
-                ReferencePanel.Visible = False
-                ActionPanel.Visible = True
+                ReferencePanel.Visible = True
+                ActionPanel.Visible = False
                 ssoPanel.Visible = False
             ElseIf CType(_taskSettings, Pelvera.DocKIT.AllList.TaskBase).GetActionType() = Pelvera.DocKIT.AllList.BaseActionType.Mixed Then
                 AllowFillinPanel.Visible = True
