@@ -270,7 +270,7 @@ Friend Class UpdateOptionsView
         End Try
     End Sub
 
-    Private Sub MoreInfoLabel_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles WarningLinkMoreInfoLabel.LinkClicked
+    Private Sub MoreInfoLabel_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs)
         Process.Start(ResourceStrings.bug() & Application.StartupPath & ResourceStrings.bui())
 
     End Sub
