@@ -156,7 +156,7 @@ Friend Class UpdateRulesView
                 FieldCombo.Items.Add(New FieldItem(My.Resources.Modified, _
                                        My.Resources.SystemFields, My.Resources.Modified, My.Resources.DateTime, FieldComeFrom.SharePointSystemFields))
                 FieldCombo.Items.Add(New FieldItem(My.Resources.Type, _
-                                       My.Resources.SystemFields, My.Resources.Type, My.Resources.DateTime, FieldComeFrom.SharePointSystemFields))
+                                       My.Resources.SystemFields, My.Resources.Type, My.Resources.String, FieldComeFrom.SharePointSystemFields))
                 FieldCombo.Items.Add(New FieldItem(My.Resources.CreatedBy, _
                                        My.Resources.SystemFields, My.Resources.CreatedBy, My.Resources.String, FieldComeFrom.SharePointSystemFields))
                 FieldCombo.Items.Add(New FieldItem(My.Resources.ModifiedBy, _
@@ -870,9 +870,16 @@ Friend Class UpdateRulesView
                             sBackupInternalList = sBackupInternalList.Substring(1)
                         End If
                     Else
+                        ' A sub-rule rule has its open brackets appended to an empty
+                        ' InternalRule, so they sit at the start of it.
+                        If Not selectedItem.SubRule Is Nothing Then
+                            If sBackupInternalList.StartsWith(My.Resources.OpenBracket) Then
+                                sBackupValueList = sBackupValueList.Substring(0, 4) + sBackupValueList.Substring(5)
+                                sBackupInternalList = sBackupInternalList.Substring(1)
+                            End If
                         ' With a count of 1, this looks only at position 4, the first character
                         ' after the And/Or literal.
-                        If sBackupInternalList.IndexOf(My.Resources.OpenBracket, 4, 1) <> -1 Then
+                        ElseIf sBackupInternalList.IndexOf(My.Resources.OpenBracket, 4, 1) <> -1 Then
                             sBackupValueList = sBackupValueList.Substring(0, 4) + sBackupValueList.Substring(5)
                             sBackupInternalList = sBackupInternalList.Substring(0, 4) + sBackupInternalList.Substring(5)
                         End If
