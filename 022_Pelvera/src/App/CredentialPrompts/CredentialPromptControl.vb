@@ -182,7 +182,7 @@ Partial Public Class CredentialPromptControl
         txtPassword.Text = ""
     End Sub
 
-    Private Sub txtPassword_Textchanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtPassword_Textchanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPassword.TextChanged
         ' A cleared Tag marks the password as typed by the user.
         txtPassword.Tag = ""
         _credentialChanged = True
