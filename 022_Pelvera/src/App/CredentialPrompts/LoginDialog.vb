@@ -78,9 +78,9 @@ Namespace App.CredentialPrompts
                     Else
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("LoginDialog", "Can't connect to the Sharepoint Server", _
                                                                  "Please enter proper login details.")
-                        ' An unparsable name is only logged. The caller then gets the current-user
-                        ' credentials, not an error.
-                        Return System.Net.CredentialCache.DefaultCredentials
+                        ' An unparsable name is logged and passed on as entered, with no domain,
+                        ' together with the entered password.
+                        Return New System.Net.NetworkCredential(profileListCombo.Text, password)
                     End If
                 End If
             End Get
@@ -109,9 +109,10 @@ Namespace App.CredentialPrompts
         End Sub
 
         Private Sub ProfileBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
-            Dim addnewProfile As New CredentialDialog
-            ' The result of the profile dialog is ignored. The list is reloaded every time.
-            addnewProfile.ShowDialog(Me)
+            Using addnewProfile As New CredentialDialog
+                ' The result of the profile dialog is ignored. The list is reloaded every time.
+                addnewProfile.ShowDialog(Me)
+            End Using
 
             'Refresh the combobox
             UpdateProfileList()
