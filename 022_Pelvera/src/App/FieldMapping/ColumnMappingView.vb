@@ -321,8 +321,9 @@ Partial Public Class ColumnMappingView
         Try
             processStatusUpdater.StartProcess(Me, "LoadMapList", Nothing)
             ColumnMappingPanel.Enabled = True
-            ' selectedIndex is never assigned, so the first entry is selected. The template
+            ' The task's template is selected, or the first entry when it is not listed. The template
             ' combo's handler ignores this because IsLoadingForm is still False.
+            selectedIndex = Math.Max(0, columnMappingCombo.Items.IndexOf(If(TaskSettings.Lookup.TemplateName, String.Empty)))
             columnMappingCombo.SelectedIndex = selectedIndex
             ' The grid is then built from the template name stored in the task, not from the combo
             ' selection made above.
@@ -334,8 +335,8 @@ Partial Public Class ColumnMappingView
 
     Private Function GetColumnMapCols() As List(Of String)
         Dim selectedCols As New List(Of String)
-        If TaskSettings.Lookup.Columns IsNot Nothing Then
-            ' Returns an empty list when Lookup.Columns is Nothing.
+        If TaskSettings.Lookup.Columns IsNot Nothing AndAlso TaskSettings.Metadata.selectedColumns IsNot Nothing Then
+            ' Returns an empty list when Lookup.Columns or the selected columns are Nothing.
             selectedCols.AddRange(TaskSettings.Metadata.selectedColumns.Select(Function(z) z).ToArray)
         End If
         Return selectedCols
@@ -359,6 +360,9 @@ Partial Public Class ColumnMappingView
                 AppUtilities.ComHandles.LockWindowUpdate(ColumnMappingContainer.Handle)
             End If
 
+            For Each oldControl As Control In ControlPanel.Controls.Cast(Of Control)().ToList()
+                oldControl.Dispose()
+            Next
             ControlPanel.Controls.Clear()
             columns.Clear()
             ' Nothing and an empty name both load the none template.
@@ -1444,10 +1448,10 @@ Partial Public Class ColumnMappingView
 
                                     ' The default template is placed straight after the none
                                     ' entry.
-                                    columnMappingCombo.Items.Insert(1, System.IO.Path.GetFileNameWithoutExtension(file))
+                                    columnMappingCombo.Items.Insert(1, file)
                                 Else
 
-                                    columnMappingCombo.Items.Add(System.IO.Path.GetFileNameWithoutExtension(file))
+                                    columnMappingCombo.Items.Add(file)
                                 End If
                             Next
                         End If
@@ -1750,7 +1754,6 @@ Partial Public Class ColumnMappingView
                     ' Index 3 is the Name row's button, so the Name row can never be removed. The
                     ' first removable button is at index 7.
                     If index >= 7 Then
-                        rowIndex = rowIndex - 1
 
                         ' The controls are removed from the highest index down, so each remaining
                         ' index still points at the same control.
