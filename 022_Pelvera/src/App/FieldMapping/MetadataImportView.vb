@@ -447,7 +447,7 @@ Public Class MetadataImportView
         ElseIf cmdViewExtractedMetadata.Enabled = False Then
             ShowInfo(txtFileName, ResourceStrings.ExtractMetadataMessage(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
-        ElseIf _TaskSetting.GetBaseActionType() <> BaseActionType.Attachment And ReferenceComboBox.SelectedIndex = 0 Then
+        ElseIf _TaskSetting.GetBaseActionType() <> BaseActionType.Attachment And _TaskSetting.GetBaseActionType() <> BaseActionType.StandardActionOnly And ReferenceComboBox.SelectedIndex = 0 Then
             ShowInfo(ReferenceComboBox, ResourceStrings.SelectReferenceFieldMessage(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         ElseIf _TaskSetting.GetBaseActionType() = BaseActionType.AttachmentAndStandardAction And ActionComboBox.SelectedIndex = 0 Then
@@ -508,7 +508,7 @@ Public Class MetadataImportView
                 _TaskSetting.Metadata.StandardActionOption = False
                 _TaskSetting.Metadata.MixedActionOption = True
                 _TaskSetting.Metadata.ItemAction = ItemActionOptions.Mixed
-                _TaskSetting.Metadata.ActionColumn = Me.ActionComboBox.Text
+                _TaskSetting.Metadata.ActionColumn = If(Me.ActionComboBox.SelectedIndex = 0, "", Me.ActionComboBox.Text)
             Else
                 If AttachmentPanel.Visible = False Then
                     _TaskSetting.Metadata.StandardActionOption = True
@@ -648,6 +648,7 @@ Public Class MetadataImportView
         previewDialog.RowCount = SelectRowCount
         previewDialog.DataFilePageReader = _TaskSetting.Lookup
         previewDialog.ShowDialog()
+        previewDialog.Dispose()
         previewDialog = Nothing
         Me.FindForm().Refresh()
     End Sub
@@ -684,7 +685,7 @@ Public Class MetadataImportView
                 End If
                 ' The embedded sample is copied to the working folder so it can be opened from
                 ' disk.
-                fsOutCSV = New FileStream(AppUtilities.CredentialParser.GetWorkingFolder() + ResourceStrings.SampleMetadataFile(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                fsOutCSV = New FileStream(AppUtilities.CredentialParser.GetWorkingFolder() + ResourceStrings.SampleMetadataFile(), FileMode.Create, FileAccess.ReadWrite)
                 csvSettingDataStream = New StreamReader(csvFileDataStream)
                 strCSVText = csvSettingDataStream.ReadToEnd()
                 swOutDISVData = New StreamWriter(fsOutCSV)
@@ -734,7 +735,7 @@ Public Class MetadataImportView
                     ' if it doesn't, create it
                     System.IO.Directory.CreateDirectory(AppUtilities.CredentialParser.GetWorkingFolder())
                 End If
-                fsOutExcel = New FileStream(AppUtilities.CredentialParser.GetWorkingFolder() + ResourceStrings.SampleExcelFile(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                fsOutExcel = New FileStream(AppUtilities.CredentialParser.GetWorkingFolder() + ResourceStrings.SampleExcelFile(), FileMode.Create, FileAccess.ReadWrite)
                 wrtbinary = New BinaryWriter(fsOutExcel)
                 If wrtbinary IsNot Nothing Then
                     ' VB array bounds are upper bounds, so this buffer holds 4097 bytes. Each Read
@@ -922,6 +923,7 @@ Public Class MetadataImportView
                 newWidth = CType(g.MeasureString(item, itemFont).Width, Integer) + vertScrollBarWidth
                 If maxWidth < newWidth Then maxWidth = newWidth
             Next
+            g.Dispose()
             cbo.DropDownWidth = maxWidth
         Catch objException As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ModuleName(), ResourceStrings.DropDownWidthError(), objException.Message)
