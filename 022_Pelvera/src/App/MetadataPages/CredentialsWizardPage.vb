@@ -125,13 +125,12 @@ Partial Public Class CredentialsWizardPage
                 ' Reloads the list so a name that was just added appears in it.
                 LoadUsernames()
             End If
-        Catch ex As Exception
-            Logging.LogHost.GetInstance().WriteToLog(MessageText.UserContextError(), "UserContextTaskViewHandler.submit", ex.Message)
-        Finally
-            ' Runs even when storing the credential failed, so the page is always marked dirty and
-            ' the base save always happens.
+            ' Skipped when storing the credential failed, so the page is only marked dirty and
+            ' the base save only happens after a successful store.
             MyBase.Navigator.IsDirty = True
             MyBase.Save()
+        Catch ex As Exception
+            Logging.LogHost.GetInstance().WriteToLog(MessageText.UserContextError(), "UserContextTaskViewHandler.submit", ex.Message)
         End Try
     End Sub
 
@@ -166,9 +165,10 @@ Partial Public Class CredentialsWizardPage
             End If
         Catch ex As Exception
             Logging.LogHost.GetInstance().WriteToLog(MessageText.UserContextError(), "UserContextTaskViewHandler.Validate", ex.Message)
+            Return False
         End Try
-        ' Also reached after a caught exception, so a failure inside Validate is only logged and
-        ' never blocks moving on.
+        ' Not reached after a caught exception, so a failure inside Validate is logged and
+        ' blocks moving on.
         Return True
     End Function
 
@@ -244,8 +244,9 @@ Partial Public Class CredentialsWizardPage
     End Sub
 
     Private Sub UserSelectButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles UserSelectButton.Click
-        Dim frmCredentials As New c.CredentialBrowserDialog
-        frmCredentials.ShowDialog(Me)
+        Using frmCredentials As New c.CredentialBrowserDialog
+            frmCredentials.ShowDialog(Me)
+        End Using
         ' Reloads the names after the dialog closes so changes made there show up.
         LoadUsernames()
         RefreshNavigation()
