@@ -592,7 +592,7 @@ Partial Public Class LookupPage
                 If Not Directory.Exists(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438()) Then
                     Directory.CreateDirectory(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438())
                 End If
-                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blg(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blg(), FileMode.Create, FileAccess.ReadWrite)
                 reader = New StreamReader(resourceStream)
                 ' StreamReader and StreamWriter decode and re-encode the content, so this path
                 ' suits text; SaveSampleMenuItem_Click copies bytes unchanged.
@@ -633,7 +633,7 @@ Partial Public Class LookupPage
                 If Not Directory.Exists(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438()) Then
                     Directory.CreateDirectory(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438())
                 End If
-                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blc(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                targetStream = New FileStream(AppHost.CredentialNameHelper.__ne2746640d06a190b756fd438() & MessageText.blc(), FileMode.Create, FileAccess.ReadWrite)
                 writer = New BinaryWriter(targetStream)
                 If writer IsNot Nothing Then
                     ' VB array bounds are inclusive, so this holds 4097 bytes. Only the count
