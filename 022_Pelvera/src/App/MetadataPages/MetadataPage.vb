@@ -254,6 +254,7 @@ Partial Public Class MetadataPage
             End If
             ' This default is overwritten by the saved CountAsError value just below.
             Me.CountErrorsComboBox.SelectedIndex = 0
+            Me.ContinueWithWarningsCheckBox.Visible = True
             If (CType(m_Task, TaskBase).CurrentAction = BaseActionType.StandardActions) Then
                 Me.SelectionPanel.Visible = True
                 Me.DateTimeFormatPanel.Visible = True
@@ -672,10 +673,10 @@ Partial Public Class MetadataPage
         Me.ResetButton.Enabled = False
         Me.SheetComboBox.Items.Clear()
         Me.ColumnsCheckedListBox.Items.Clear()
+        Me.SelectAllCheckBox.Checked = False
         ' Checking NoMetadata runs its handler, which disables the column list and the select-all
         ' box.
         Me.NoMetadataRadio.Checked = True
-        Me.SelectAllCheckBox.Checked = False
         Me.SettingsPanel.Enabled = False
         Me.RowCountLabel.Text = ""
         IsDirty = True
@@ -726,7 +727,7 @@ Partial Public Class MetadataPage
                 If Not System.IO.Directory.Exists(AppHost.CredentialNameHelper.GetTemplateDirectory()) Then
                     System.IO.Directory.CreateDirectory(AppHost.CredentialNameHelper.GetTemplateDirectory())
                 End If
-                fileStream = New System.IO.FileStream(String.Concat(AppHost.CredentialNameHelper.GetTemplateDirectory(), MessageText.TextTemplateFileName), System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+                fileStream = New System.IO.FileStream(String.Concat(AppHost.CredentialNameHelper.GetTemplateDirectory(), MessageText.TextTemplateFileName), System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite)
                 reader = New System.IO.StreamReader(resourceStream)
                 content = reader.ReadToEnd()
                 writer = New System.IO.StreamWriter(fileStream)
@@ -764,7 +765,7 @@ Partial Public Class MetadataPage
                 If Not System.IO.Directory.Exists(AppHost.CredentialNameHelper.GetTemplateDirectory()) Then
                     System.IO.Directory.CreateDirectory(AppHost.CredentialNameHelper.GetTemplateDirectory())
                 End If
-                fileStream = New System.IO.FileStream(String.Concat(AppHost.CredentialNameHelper.GetTemplateDirectory(), MessageText.BinaryTemplateFileName), System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+                fileStream = New System.IO.FileStream(String.Concat(AppHost.CredentialNameHelper.GetTemplateDirectory(), MessageText.BinaryTemplateFileName), System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite)
                 writer = New System.IO.BinaryWriter(fileStream)
                 If writer IsNot Nothing Then
                     ' New Byte(4096) sets the upper bound, not the length, so the buffer holds
