@@ -415,9 +415,10 @@ Friend Class MetadataRulesForm
             Next
         Catch ex As Exception
             LogHost.GetLogger().WriteToLog(MessageText.LogFileName(), MessageText.LogSourceBalance(), ex.Message)
+            Return False
         Finally
-            ' The result is computed from the counts so far. After an exception, such as a Nothing
-            ' InternalRule, only the rules before it are reflected.
+            ' The result is computed from the counts. After an exception, such as a Nothing
+            ' InternalRule, the check fails.
             return_val = (intDateCount = intTextcount)
         End Try
         Return return_val
@@ -660,7 +661,7 @@ Friend Class MetadataRulesForm
             ElseIf objCmbItem.DisplayName = MessageText.SystemField11() Then
                 ' Keep these options in step with the ValueCombo lists filled in
                 ' OperatorCombo_SelectedIndexChanged. An option listed there but missing here gets
-                ' no stored number.
+                ' no stored number, and no rule is added.
                 If value1 = MessageText.ValueOption01() Then
                     Quotationstring = sImage & MessageText.RuleStart() & objCmbItem.InternalText() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(1200)
                 ElseIf value1 = MessageText.ValueOption02() Then
@@ -737,6 +738,8 @@ Friend Class MetadataRulesForm
                     Quotationstring = sImage & MessageText.RuleStart() & objCmbItem.InternalText() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(118)
                 ElseIf value1 = MessageText.ValueOption38() Then
                     Quotationstring = sImage & MessageText.RuleStart() & objCmbItem.InternalText() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(115)
+                Else
+                    Exit Sub
                 End If
 
                 DisplayString = sImage & MessageText.RuleStart() & objCmbItem.ToString() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(value1)
@@ -755,6 +758,8 @@ Friend Class MetadataRulesForm
                     Quotationstring = sImage & MessageText.RuleStart() & objCmbItem.InternalText() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(1)
                 ElseIf value1 = MessageText.ValueOption28() Then
                     Quotationstring = sImage & MessageText.RuleStart() & objCmbItem.InternalText() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(4)
+                Else
+                    Exit Sub
                 End If
 
                 DisplayString = sImage & MessageText.RuleStart() & objCmbItem.ToString() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(value1)
@@ -869,8 +874,8 @@ Friend Class MetadataRulesForm
         ' Removes a parenthesis only where MoveRules puts one: position 0 of the first rule,
         ' position 4 of a later rule, or the last character. Display and stored text are cut at
         ' the same positions, so both must keep the same prefix layout. A stored text shorter than
-        ' five characters makes the position-4 lookup throw; the catch logs it and leaves the rule
-        ' as it was.
+        ' five characters has its first opening parenthesis removed instead of the position-4
+        ' lookup.
         Try
             Dim sDisplay, sQuotationstring As String
             Dim iSelectIndex As Integer = Me.RuleList.SelectedIndex
@@ -886,11 +891,17 @@ Friend Class MetadataRulesForm
                             sDisplay = sDisplay.Substring(1)
                             sQuotationstring = sQuotationstring.Substring(1)
                         End If
+                    ElseIf sQuotationstring.Length < 5 Then
+                        ' A sub-rule item holds only its appended parentheses in the stored text.
+                        If sQuotationstring.IndexOf(MessageText.OpenParen()) <> -1 Then
+                            sDisplay = sDisplay.Substring(0, 4) & sDisplay.Substring(5)
+                            sQuotationstring = sQuotationstring.Remove(sQuotationstring.IndexOf(MessageText.OpenParen()), MessageText.OpenParen().Length)
+                        End If
                     ElseIf sQuotationstring.IndexOf(MessageText.OpenParen(), 4, 1) <> -1 Then
                         sDisplay = sDisplay.Substring(0, 4) & sDisplay.Substring(5)
                         sQuotationstring = sQuotationstring.Substring(0, 4) & sQuotationstring.Substring(5)
                     End If
-                ElseIf sQuotationstring.EndsWith(MessageText.CloseParen()) Then
+                ElseIf sQuotationstring.EndsWith(MessageText.CloseParen()) AndAlso sDisplay.EndsWith(MessageText.CloseParen()) Then
                     sDisplay = sDisplay.Substring(0, sDisplay.Length - 1)
                     sQuotationstring = sQuotationstring.Substring(0, sQuotationstring.Length - 1)
                 End If
@@ -1065,10 +1076,11 @@ Friend Class MetadataRulesForm
     ''' fields appear, which also clears the field selection.
     ''' </summary>
     Private Sub BTN_IMPORT_RULE(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
-        Dim obj As New ExportTaskViews.SubRulesDialog(Me._mrsetRuleSettings)
-        If obj.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            LoadMetadataFields(Me._mrsetRuleSettings)
-        End If
+        Using obj As New ExportTaskViews.SubRulesDialog(Me._mrsetRuleSettings)
+            If obj.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                LoadMetadataFields(Me._mrsetRuleSettings)
+            End If
+        End Using
     End Sub
 
     ''' <summary>
