@@ -29,7 +29,7 @@ Public Class FieldNameEditorDialog
         If String.IsNullOrEmpty(Me.FieldNameTextBox.Text) = False Then
             result = FieldExists(Me.FieldNameTextBox.Text.Trim(), Me.gridView)
             If result = False Then
-                Me.gridView.Rows.Add(Me.FieldNameTextBox.Text, Me.FieldTypeComboBox.Text)
+                Me.gridView.Rows.Add(Me.FieldNameTextBox.Text.Trim(), Me.FieldTypeComboBox.Text)
                 FieldNameTextBox.Text = ""
                 FieldTypeComboBox.Text = ResourceStrings.μ()
                 If Me.gridView.Rows.Count > 0 Then
@@ -67,7 +67,7 @@ Public Class FieldNameEditorDialog
 
     Public Function UpdateExistingFieldType(ByVal gridView As DataGridView)
         For i As Integer = 0 To gridView.Rows.Count - 1
-            If gridView(0, i).Value.ToString().ToLower() = FieldNameTextBox.Text.ToLower() Then
+            If gridView(0, i).Value.ToString().ToLower() = FieldNameTextBox.Text.Trim().ToLower() Then
                 gridView(1, i).Value = FieldTypeComboBox.Text.Trim()
                 Exit For
             End If
