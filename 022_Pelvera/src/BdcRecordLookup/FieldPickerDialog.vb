@@ -36,7 +36,7 @@ Public Class FieldPickerDialog
                 Me.FieldList.Items.Add(item)
             Next
         End If
-        Me.FieldList.Items.Item(0).Selected = True
+        If Me.FieldList.Items.Count > 0 Then Me.FieldList.Items.Item(0).Selected = True
 
     End Sub
 
