@@ -646,6 +646,18 @@ Public Class MetadataUpdateForm
                 metadataFieldSelectorDialog1.Dispose()
                 metadataFieldSelectorDialog1 = Nothing
             End If
+            If multiLineDialog IsNot Nothing Then
+                multiLineDialog.Dispose()
+                multiLineDialog = Nothing
+            End If
+            If businessDataDialog IsNot Nothing Then
+                businessDataDialog.Dispose()
+                businessDataDialog = Nothing
+            End If
+            If termSelectorDialog IsNot Nothing Then
+                termSelectorDialog.Dispose()
+                termSelectorDialog = Nothing
+            End If
         End Try
     End Sub
 
@@ -1066,8 +1078,8 @@ Public Class MetadataUpdateForm
     End Sub
 
     ''' <summary>
-    ''' Turns a Created row into settings. The value is parsed with the invariant culture and taken
-    ''' as UTC, so "2/25/2012 10:30" gives 10:30 UTC. A value that cannot be parsed switches the
+    ''' Turns a Created row into settings. The value is parsed with the current culture, as the
+    ''' picker shows it, and taken as UTC, so a 10:30 value gives 10:30 UTC. A value that cannot be parsed switches the
     ''' option to DoNotImport while the Import flag stays True.
     ''' </summary>
     Private Sub CreatedDate_Score(ByVal metaColumn As String, ByVal fileOption As Boolean)
@@ -1083,7 +1095,7 @@ Public Class MetadataUpdateForm
                 If settings.Metadata.ImportFileCreatedDate = True Then
                     settings.Metadata.FileCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Custom
                     ' Gets the custome date from the metaColumn.
-                    If DateTime.TryParse(metaColumn, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, FileModifiedDT) = False Then
+                    If DateTime.TryParse(metaColumn, CultureInfo.CurrentCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, FileModifiedDT) = False Then
                         settings.Metadata.FileCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotImport
                     End If
                 Else
@@ -1103,7 +1115,7 @@ Public Class MetadataUpdateForm
                 If settings.Metadata.ImportFolderCreatedDate = True Then
                     settings.Metadata.FolderCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Custom
                     ' Gets the custome date from the metaColumn.
-                    If DateTime.TryParse(metaColumn, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, FolderModifiedDT) = False Then
+                    If DateTime.TryParse(metaColumn, CultureInfo.CurrentCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, FolderModifiedDT) = False Then
                         settings.Metadata.FolderCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotImport
                     End If
                 Else
@@ -1368,6 +1380,10 @@ Public Class MetadataUpdateForm
         settings.Metadata.ImportFolderModifiedDate = False
         settings.Metadata.FolderModifiedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotImport
         settings.Metadata.FolderModifiedDate = ""
+
+        settings.Metadata.ImportFileCreatedBy = False
+        settings.Metadata.FileCreatedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotImport
+        settings.Metadata.FileCreatedBy = ""
 
         settings.Metadata.ImportFolderCreatedBy = False
         settings.Metadata.FolderCreatedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotImport
@@ -1678,7 +1694,7 @@ Public Class MetadataUpdateForm
                 ' caller, where GetGroupsFromWebService reads it for the status icon and the
                 ' system fields.
                 If documentCenterService.GetServerVersion().GetFamily() <> Pelvera.SharePoint.Remoting.SPVersionFamily.SPVF_Unknown Then
-                    Me.useDockitServices = Services2.Probe.HasServices(documentCenterService.GetUrl(), CType(CObj(Me.credential), Connections.SiteConnector))
+                    Me.useDockitServices = Services2.Probe.HasServices(documentCenterService.GetUrl(), Me.requestManagerObject)
                     DirectCast(Me._caller, ITaskWizardNavigator).HasDocKITServices = Me.useDockitServices
                 End If
             ElseIf processName = ResourceStrings.ScreenLoadProcess() Then 'Web service connection status update
