@@ -194,7 +194,9 @@ Namespace BdcRecordLookup
             End If
             ' This switches from the italic grey prompt style to regular black once the user
             ' engages.
-            txtcustom.Font = New System.Drawing.Font("", 8, FontStyle.Regular)
+            If txtcustom.Font.Style <> FontStyle.Regular OrElse txtcustom.Font.Size <> 8 Then
+                txtcustom.Font = New System.Drawing.Font("", 8, FontStyle.Regular)
+            End If
             txtcustom.ForeColor = System.Drawing.Color.Black
         End Sub
 
@@ -202,7 +204,9 @@ Namespace BdcRecordLookup
             If txtcustom.Text.EndsWith(My.Resources.strEnterYourtext) Then
                 txtcustom.Text = ""
             End If
-            txtcustom.Font = New System.Drawing.Font("", 8, FontStyle.Regular)
+            If txtcustom.Font.Style <> FontStyle.Regular OrElse txtcustom.Font.Size <> 8 Then
+                txtcustom.Font = New System.Drawing.Font("", 8, FontStyle.Regular)
+            End If
             txtcustom.ForeColor = System.Drawing.Color.Black
         End Sub
 
