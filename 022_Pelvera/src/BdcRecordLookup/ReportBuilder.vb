@@ -259,7 +259,7 @@ Public Class ReportBuilder
                 ElseIf updateTaskSettings.DestinationSite.SaveCredential Then
                     BuildMetadataRow(ResourceStrings.AccountInfoLabel, String.Concat(ResourceStrings.AccountQuotePrefix, StringFormat.Quotes(updateTaskSettings.DestinationSite.UserContextName), ResourceStrings.AccountQuoteSuffix))
                 Else
-                    BuildMetadataRow(ResourceStrings.AccountInfoLabel, ResourceStrings.Office365Account)
+                    BuildMetadataRow(ResourceStrings.AccountInfoLabel, ResourceStrings.CurrentUserAccount)
                 End If
             End If
         Catch ex As Exception
@@ -1087,8 +1087,10 @@ Public Class ReportBuilder
                     Select Case _mappingSettings.MetadataSettings.FileCreatedByOptions
                         Case SystemUserUpdateOptions.UseByID
                             BuildMetadataRow(ResourceStrings.CreatedByRowLabel, String.Concat(ResourceStrings.CreatedByIdPrefix, StringFormat.Quotes(_mappingSettings.MetadataSettings.FileCreatedBy), ResourceStrings.ValueSuffix))
-                        Case Else
+                        Case SystemUserUpdateOptions.PreviousImportUser
                             BuildMetadataRow(ResourceStrings.CreatedByRowLabel, String.Concat(ResourceStrings.PreviousImportPrefix, StringFormat.Quotes(_mappingSettings.MetadataSettings.FileCreatedBy), ResourceStrings.ValueSuffix))
+                        Case Else
+                            BuildMetadataRow(ResourceStrings.CreatedByRowLabel, ResourceStrings.NoText)
                     End Select
                 Else
                     BuildMetadataRow(ResourceStrings.CreatedByRowLabel, ResourceStrings.NoText)
