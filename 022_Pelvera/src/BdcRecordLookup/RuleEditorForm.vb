@@ -156,9 +156,8 @@ Partial Public Class RuleEditorForm
             FieldCombo.Items.Add(New FilterField(ResourceStrings.CreatedField, ResourceStrings.FieldSuffix, ResourceStrings.CreatedField, ResourceStrings.DateTimeFieldType, False, False))
             FieldCombo.Items.Add(New FilterField(ResourceStrings.AuthorField, ResourceStrings.FieldSuffix, ResourceStrings.AuthorField, ResourceStrings.DateTimeFieldType, False, False))
             FieldCombo.Items.Add(New FilterField(ResourceStrings.ModifiedField, ResourceStrings.FieldSuffix, ResourceStrings.ModifiedField, ResourceStrings.TextFieldType, False, False))
-            ' If targetClient is Nothing, this line throws. The outer Catch logs it and the combo
-            ' keeps only the three fields added above.
-            If targetClient.SharePointVersion = 1 Then
+            ' If targetClient is Nothing, the legacy editor field is added and loading continues.
+            If targetClient IsNot Nothing AndAlso targetClient.SharePointVersion = 1 Then
                 FieldCombo.Items.Add(New FilterField(ResourceStrings.LocationField, ResourceStrings.FieldSuffix, ResourceStrings.LocationField, ResourceStrings.NumberFieldType, True, False))
                 FieldCombo.Items.Add(New FilterField(ResourceStrings.EditorField, ResourceStrings.FieldSuffix, ResourceStrings.EditorField, ResourceStrings.TextFieldType, False, False))
             Else
@@ -639,7 +638,7 @@ Partial Public Class RuleEditorForm
                     End If
                 Else
                     ' Only a trailing close bracket is removed, one character per click.
-                    If ListItem.EndsWith(ResourceStrings.CloseBracket) Then
+                    If ListItem.EndsWith(ResourceStrings.CloseBracket) AndAlso DisplayItem.EndsWith(ResourceStrings.CloseBracket) Then
                         DisplayItem = DisplayItem.Substring(0, DisplayItem.Length - 1)
                         ListItem = ListItem.Substring(0, ListItem.Length - 1)
                     End If
@@ -830,6 +829,7 @@ Partial Public Class RuleEditorForm
                     targetClient = Nothing
                 End If
 
+                Me.remoteClient = Nothing
                 Me.spSiteRemote = New Connections.SiteConnector(Me.webCredentials, RequestEncryptor.EncryptPayload(), currentTaskSettings.DestinationSite.Authentication, currentTaskSettings.DestinationSite.Provider, Nothing)
                 Me.remoteUserCredReturn = Me.spSiteRemote.GetRemoteUserCredentialsReturn(siteUrl, "", Nothing)
                 If remoteUserCredReturn IsNot Nothing Then
