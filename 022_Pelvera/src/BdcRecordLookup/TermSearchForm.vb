@@ -80,6 +80,7 @@ Partial Public Class TermSearchForm
                             ' Separators in the path are replaced for display; the replaced form
                             ' is what ends up in the cell and the Tag.
                             termPath = term.TermPath.Replace(ResourceStrings.TermSeparator(), ResourceStrings.TermSeparatorReplacement())
+                            counter += 1
                             processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.LoadingTermsStatus(), CInt(counter / total * 100))
 
                             Dim row As New DataGridViewRow
@@ -138,6 +139,7 @@ Partial Public Class TermSearchForm
                         Else
                             termPath = termLabel
                         End If
+                        counter += 1
                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.LoadingTermsStatus(), CInt(counter / total * 100))
 
                         Dim row As New DataGridViewRow
@@ -231,7 +233,7 @@ Partial Public Class TermSearchForm
 
     Private Sub TermRecordsDatagridView_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TermRecordsDatagridView.SelectionChanged
         ' The designer starts OK disabled, so it becomes usable only once a row is selected.
-        OKButton.Enabled = TermRecordsDatagridView.SelectedRows.Count > 0
+        OKButton.Enabled = TermRecordsDatagridView.SelectedRows.Count > 0 AndAlso Not Object.Equals(TermRecordsDatagridView.SelectedRows(0).Tag, ResourceStrings.NoneTag())
     End Sub
 
     Private Delegate Function ItemTransformDelegate(ByVal item As System.Windows.Forms.ListViewItem) As System.Windows.Forms.ListViewItem
