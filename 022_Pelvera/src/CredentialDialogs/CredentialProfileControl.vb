@@ -25,6 +25,7 @@ Namespace CredentialDialogs
 
             Dim _networkCredentialSettingsDialog As New ProfileManagerDialog
             _networkCredentialSettingsDialog.ShowDialog(Me)
+            _networkCredentialSettingsDialog.Dispose()
             AddProfileListItmes()
         End Sub
 
@@ -114,6 +115,7 @@ Namespace CredentialDialogs
         Private Sub ProfileBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
             Dim _profileDialog As New ProfileManagerDialog
             _profileDialog.ShowDialog(Me)
+            _profileDialog.Dispose()
             ' Reload so that profiles added or removed in the dialog appear in the list.
             AddProfileListItmes()
         End Sub
