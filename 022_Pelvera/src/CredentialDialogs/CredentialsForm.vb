@@ -110,6 +110,7 @@ Public Class CredentialsForm
         CustomProfileManager = New ProfileManagerDialog
 
         CustomProfileManager.ShowDialog(Me)
+        CustomProfileManager.Dispose()
         ' The profile dialog may have added or removed stored accounts, so the list is reloaded.
         LoadUserProfileReference()
     End Sub
@@ -186,7 +187,7 @@ Public Class CredentialsForm
         ' Events raised while this method sets up the controls leave the dirty flag unchanged,
         ' because _isShown only becomes True at the end.
         LoadUserProfileReference()
-        Dim CurrentDomainAndUser As String = (System.Environment.UserDomainName & FOWARDSLASH & System.Environment.UserName)
+        Dim CurrentDomainAndUser As String = (System.Environment.UserDomainName & "\" & System.Environment.UserName)
         If String.Compare(CurrentDomainAndUser, UserName, StringComparison.InvariantCultureIgnoreCase) = 0 Or String.IsNullOrEmpty(UserName) Then
             UseCurrentUserContext = True
             UseSpecifiedCredentialsForScheduleTask.Checked = False
@@ -262,7 +263,7 @@ Public Class CredentialsForm
     End Sub
 
     Private Sub UseSpecifiedCredentialsForScheduleTaskPictureBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseSpecifiedCredentialsForScheduleTaskPictureBox.Click
-        System.Diagnostics.Process.Start(TARGETBLANK, HTTPHELP + Application.StartupPath + USERDEFINEDCREDENTIALDOCLINK)
+        System.Diagnostics.Process.Start(HTTPHELP + Application.StartupPath + USERDEFINEDCREDENTIALDOCLINK)
     End Sub
 End Class
 End Namespace
