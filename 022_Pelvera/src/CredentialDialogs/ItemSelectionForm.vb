@@ -1224,13 +1224,14 @@ Public Class ItemSelectionForm
             Try
                 Dim message As String = ""
                 web = connector.ConnectObject(listUrl, message, Nothing)
+                Dim connectedList As ConnectedList = web.GetListById(listUrl)
                 s_connectedWeb = web
-                Return web.GetListById(listUrl)
+                Return connectedList
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("all_list_manager_ui_ssm", BaseTitle.RemoteListConnection, ex.Message)
                 Return Nothing
             Finally
-                If (web IsNot Nothing) Then
+                If (web IsNot Nothing AndAlso web IsNot s_connectedWeb) Then
                     web.Dispose()
                     web = Nothing
                 End If
