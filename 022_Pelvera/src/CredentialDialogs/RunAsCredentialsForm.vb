@@ -36,7 +36,7 @@ Public Class RunAsCredentialsForm
             ' Both values are stored before the checks, so they hold the last attempt even when it
             ' is refused.
             m_UserName = Me.txtUserName.Text.Trim()
-            m_Password = Me.txtPassword.Text.Trim()
+            m_Password = Me.txtPassword.Text
 
             Try
 
@@ -62,9 +62,10 @@ Public Class RunAsCredentialsForm
 
             Catch ex As Exception
 
-                ' Any exception from the lookup or validation is logged, not shown, and the dialog
+                ' Any exception from the lookup or validation is logged and shown, and the dialog
                 ' stays open.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("UserCredentialForm", "validateCredential", ex.Message)
+                System.Windows.Forms.MessageBox.Show("The credential could not be validated: " & ex.Message, "Pelvera", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
 
             End Try
 
@@ -90,7 +91,7 @@ Public Class RunAsCredentialsForm
             End If
             Return False
         Else
-            If String.Compare(Me.txtPassword.Text.Trim(), Me.txtConfirmPassword.Text.Trim(), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+            If String.CompareOrdinal(Me.txtPassword.Text, Me.txtConfirmPassword.Text) = 0 Then
                 Return True
             Else
                 System.Windows.Forms.MessageBox.Show("Password and confirm password values are not matching.", "Pelvera", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
