@@ -89,6 +89,7 @@ Partial Public Class SharePointLoginForm
         Try
             ' Cleared first because an empty message is what selects the grey status.
             _ErrorMessages = String.Empty
+            _Status = False
             If ValidateInputs() Then
                 _SiteUrl = URLComboBox.Text.Trim
                 _UserName = ProfileList.Text
