@@ -44,12 +44,14 @@ Public Class TaskActivityForm
         Set(ByVal Value As IActivityViewer)
             activityViewerSource = Value
             ' The viewer must also implement IViewerController, or this cast throws.
-            CType(activityViewerSource, CredentialHelpers.IViewerController).SetProcessStatusUpdater(processStatusUpdater)
+            activityViewContentAccessors = CType(activityViewerSource, CredentialHelpers.IViewerController)
+            activityViewContentAccessors.SetProcessStatusUpdater(processStatusUpdater)
             ' Before the first activation, OnActivated builds the tabs. After it, they are rebuilt
             ' here.
             If WasActivated Then
                 DisplayTaskActivityPages()
                 Me.Refresh()
+                CurrentTaskActivityPageChanged()
             End If
         End Set
     End Property
