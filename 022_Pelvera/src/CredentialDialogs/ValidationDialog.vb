@@ -147,6 +147,8 @@ Public Class ValidationDialog
                     If Not matchedRows Is Nothing AndAlso Not matchedRows.Length = 0 Then
                         currentRow = matchedRows(0)
                         columnValues = New Dictionary(Of String, Object)
+                    Else
+                        currentRow = Nothing
                     End If
                     If Not currentRow Is Nothing Then
                         For Each datCol As DataColumn In currentRow.Table.Columns
@@ -210,7 +212,7 @@ Public Class ValidationDialog
                 Next
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub ErrorGridView_DealyedAutoSizeColumns(ByVal sender As Object, ByVal e As SharedControls.GridResizeEventArgs) Handles ErrorGridView.DealyedAutoSizeColumns
