@@ -386,6 +386,7 @@ Partial Public Class ExportTaskPage
             resourceStream = Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(MessageText.cqk())
             If resourceStream IsNot Nothing Then
                 browser.DocumentStream = resourceStream
+                resourceStream = Nothing
             Else
                 browser.DocumentText = MessageText.cql()
             End If
@@ -2372,8 +2373,8 @@ Partial Public Class ExportTaskPage
         End Property
 
         ''' <summary>
-        ''' CommitBatch has already closed the batch connection. This releases spareConnection and
-        ''' the buffered adapter, table and data, and a second call does nothing.
+        ''' CommitBatch normally closes the batch connection. This releases one still open,
+        ''' spareConnection and the buffered adapter, table and data, and a second call does nothing.
         ''' </summary>
         Protected Overridable Sub Dispose(ByVal disposing As Boolean)
             If Not disposedValue Then
@@ -2382,6 +2383,11 @@ Partial Public Class ExportTaskPage
                         If spareConnection.State <> ConnectionState.Closed Then spareConnection.Close()
                         spareConnection.Dispose()
                         spareConnection = Nothing
+                    End If
+                    If connection IsNot Nothing Then
+                        If connection.State <> ConnectionState.Closed Then connection.Close()
+                        connection.Dispose()
+                        connection = Nothing
                     End If
                     If adapter IsNot Nothing Then
                         adapter.Dispose()
