@@ -366,6 +366,7 @@ Namespace ExportTaskViews
         End Sub
 
         Private Sub AddFolderOptionsSummary(ByVal objTaskSettings As TaskSettings)
+            Dim blnSectionAdded As Boolean = False
             Try
                 ' Folder options are shown for every action type except DeleteItems and
                 ' DeleteFiles.
@@ -373,6 +374,7 @@ Namespace ExportTaskViews
                     AddSectionStart()
                     AddDetailSection(MessageText.FolderOptionsHeader)
                     AddDetailBodyStart()
+                    blnSectionAdded = True
                     If objTaskSettings.FolderOptions.ProcessTopLevelOnly Then
                         AddColumnSection(MessageText.TopLevelCaption, MessageText.TopLevelOnlyText)
                     Else
@@ -387,8 +389,10 @@ Namespace ExportTaskViews
             Catch ex As Exception
                 LogHost.GetLogger().WriteToLog(MessageText.SummaryReportError, MessageText.AddingFolderOptionsSection, ex.Message)
             Finally
-                AddCloseDetail()
-                AddSectionEnd()
+                If blnSectionAdded Then
+                    AddCloseDetail()
+                    AddSectionEnd()
+                End If
             End Try
         End Sub
 
@@ -397,6 +401,7 @@ Namespace ExportTaskViews
             Dim lstRules As List(Of UpdateRules)
             Dim sbRules As StringBuilder
             Dim objRule As UpdateRules
+            Dim blnSectionAdded As Boolean = False
             Try
                 ' Update rules are skipped when there are no rule settings or when the action only
                 ' deletes.
@@ -406,6 +411,7 @@ Namespace ExportTaskViews
                     AddSectionStart()
                     AddDetailSection(MessageText.RulesHeader)
                     AddDetailBodyStart()
+                    blnSectionAdded = True
                     ' The rule list and result rows appear only when a condition is applied.
                     ' Otherwise a single no-condition row is written.
                     If objRuleSettings.ApplyImportCondition Then
@@ -430,8 +436,10 @@ Namespace ExportTaskViews
             Catch ex As Exception
                 LogHost.GetLogger().WriteToLog(MessageText.RuleSummaryError, MessageText.AddingUpdateRuleSection, ex.Message)
             Finally
-                AddCloseDetail()
-                AddSectionEnd()
+                If blnSectionAdded Then
+                    AddCloseDetail()
+                    AddSectionEnd()
+                End If
             End Try
         End Sub
 
@@ -440,6 +448,7 @@ Namespace ExportTaskViews
             Dim objRuleSettings As DeleteRuleSettings
             Dim sbRules As StringBuilder
             Dim objRule As DeleteRules
+            Dim blnSectionAdded As Boolean = False
             Try
                 ' Delete rules are shown for every action type except UpdateItems and UpdateFiles,
                 ' which covers both the delete-only actions and UpdateAndDelete. They use the same
@@ -450,6 +459,7 @@ Namespace ExportTaskViews
                     AddSectionStart()
                     AddDetailSection(MessageText.RulesHeader)
                     AddDetailBodyStart()
+                    blnSectionAdded = True
                     If objRuleSettings.ApplyImportCondition Then
                         AddColumnSection(MessageText.ConditionCaption, MessageText.ApplyConditionText)
                         sbRules = New StringBuilder()
@@ -469,8 +479,10 @@ Namespace ExportTaskViews
             Catch ex As Exception
                 LogHost.GetLogger().WriteToLog(MessageText.RuleSummaryError, MessageText.AddingDeleteRuleSection, ex.Message)
             Finally
-                AddCloseDetail()
-                AddSectionEnd()
+                If blnSectionAdded Then
+                    AddCloseDetail()
+                    AddSectionEnd()
+                End If
             End Try
         End Sub
 
