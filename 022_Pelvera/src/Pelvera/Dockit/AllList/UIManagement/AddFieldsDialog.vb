@@ -17,7 +17,7 @@ Public Class AddFieldsDialog
     Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
         If Not String.IsNullOrEmpty(FieldNameTextBox.Text) Then
             If Not CheckColumnAlreadyExist(FieldNameTextBox.Text.Trim, gridView) Then
-                gridView.Rows.Add(FieldNameTextBox.Text, FieldTypeComboBox.Text)
+                gridView.Rows.Add(FieldNameTextBox.Text.Trim, FieldTypeComboBox.Text)
                 FieldNameTextBox.Text = String.Empty
                 ' The type resets to the default after each add, as on first show.
                 FieldTypeComboBox.Text = "Single Line Text"
@@ -56,7 +56,7 @@ Public Class AddFieldsDialog
     ''' </summary>
     Public Function AppendColumnValue(ByVal gridView As DataGridView)
         For intAddedColumn As Integer = 0 To gridView.Rows.Count - 1
-            If CStr(gridView.Item(0, intAddedColumn).Value.ToString().ToLower()) = FieldNameTextBox.Text.ToLower() Then
+            If CStr(gridView.Item(0, intAddedColumn).Value.ToString().ToLower()) = FieldNameTextBox.Text.Trim.ToLower() Then
                 gridView.Item(1, intAddedColumn).Value = FieldTypeComboBox.Text.Trim()
                 Exit For
             End If
