@@ -192,8 +192,10 @@ Public Class BdcRecordsViewerDialog
     End Sub
 
     ''' <summary>
-    ''' When Nothing comes back, the grid and the previous m_MatchedRecordCount are left as they
-    ''' were. An empty array clears the grid, including its columns.
+    ''' When Nothing comes back without an error message, the grid and the previous
+    ''' m_MatchedRecordCount are left as they were. When Nothing comes back with an error message,
+    ''' the grid is cleared, the count is reset and the message is logged. An empty array clears
+    ''' the grid, including its columns.
     ''' </summary>
     Private Function LoadBDCRecords() As Boolean
         Dim errorMessage As String = Nothing
@@ -257,6 +259,10 @@ Public Class BdcRecordsViewerDialog
                         BDCRecordsDatagridView.Rows.Add(viewDataGridViewRow)
                     End If
                 Next
+            ElseIf Not String.IsNullOrEmpty(errorMessage) Then
+                m_MatchedRecordCount = 0
+                ClearAll(BDCRecordsDatagridView)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("BdcRecordsViewerDialog", ProcessNames.LoadContent, errorMessage)
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("BdcRecordsViewerDialog", ProcessNames.LoadContent, ex.Message)
