@@ -490,10 +490,14 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
             End If
 
             If SourceTreeView.SelectedNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(selectedNode.FullPath) And Not String.IsNullOrEmpty(_listName) Then
-                ' Replace with Nothing removes every occurrence of the list name from the path.
+                ' Only the leading list name is removed from the path.
                 ' For example, "Docs\A\B" with list "Docs" gives "\A\B". An occurrence inside a
-                ' folder name is removed too.
-                FolderUrlTextBox.Text = selectedNode.FullPath.Replace(_listName, Nothing)
+                ' folder name is kept.
+                If selectedNode.FullPath.StartsWith(_listName, StringComparison.Ordinal) Then
+                    FolderUrlTextBox.Text = selectedNode.FullPath.Substring(_listName.Length)
+                Else
+                    FolderUrlTextBox.Text = selectedNode.FullPath
+                End If
                 If SourceTreeView.TopNode IsNot Nothing Then
                     ' Up is disabled only when the selected node is the top node.
                     UpToolStripButton.Enabled = Not SourceTreeView.SelectedNode.Equals(SourceTreeView.TopNode)
