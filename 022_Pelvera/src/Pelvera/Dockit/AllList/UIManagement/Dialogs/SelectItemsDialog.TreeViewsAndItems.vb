@@ -239,11 +239,12 @@ Partial Public Class SelectItemsDialog
                 End With
             End If
 
-            ' Length counts characters, not failed items. Any builder of 10 or more characters
-            ' shows the generic ManyItemsCannotAdded message instead of the list of URLs.
-            If errorMessageBuilder.Length > 0 And errorMessageBuilder.Length < 10 Then
+            ' Failed items are counted by line. Ten or more failed items show the generic
+            ' ManyItemsCannotAdded message instead of the list of URLs.
+            Dim failedItemCount As Integer = errorMessageBuilder.ToString().Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Length
+            If failedItemCount > 0 And failedItemCount < 10 Then
                 Me.Invoke(Function() errorMessageBuilder.ShowAsDialog())
-            ElseIf errorMessageBuilder.Length >= 10 Then
+            ElseIf failedItemCount >= 10 Then
                 Me.Invoke(Function() MessageBox.Show(processStatusUpdater.UpdaterUI, ManyItemsCannotAdded, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation))
             Else
 
@@ -316,9 +317,10 @@ Partial Public Class SelectItemsDialog
                     Next
                 End With
             End If
-            If errorMessageBuilder.Length > 0 And errorMessageBuilder.Length < 10 Then
+            Dim failedItemCount As Integer = errorMessageBuilder.ToString().Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Length
+            If failedItemCount > 0 And failedItemCount < 10 Then
                 Me.Invoke(Function() errorMessageBuilder.ShowAsDialog())
-            ElseIf errorMessageBuilder.Length >= 10 Then
+            ElseIf failedItemCount >= 10 Then
                 Me.Invoke(Function() MessageBox.Show(processStatusUpdater.UpdaterUI, ManyItemsCannotAdded, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation))
             Else
                 If errorButtonMessage <> String.Empty Then
@@ -415,6 +417,9 @@ Partial Public Class SelectItemsDialog
                 End If
                 rowIndex = rowIndex - 1
             Loop
+            _taskSettings.UpdateItems.ContentTable.AcceptChanges()
+
+            ShowItemCount()
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog([Module], RemoveAllItemsToDeleteError, ex.Message)
         Finally
