@@ -155,12 +155,19 @@ Partial Public Class MetadataOptionsDialog
 
         Try
 
-            ' Column 1 is what the user sees and column 3 what is processed; for users both get
-            ' the same text.
+            ' Column 1 is what the user sees and column 3 what is processed; for users in the file
+            ' grid column 3 takes the picked names left in Tag, as adding does, otherwise the same
+            ' text.
             If (fieldType = My.Resources.PersonOrGroup Or fieldType = My.Resources.UserField) Then
 
                 gridView(1, rowIndex).Value = fieldValue
-                gridView(3, rowIndex).Value = fieldValue
+                If (gridView Is FileMetadataView AndAlso MetadataOptionsComboBox.Visible AndAlso SpecifyPanel.Enabled AndAlso Not String.IsNullOrEmpty(SpecifyValueTextBox.Tag)) Then
+                    gridView(3, rowIndex).Value = SpecifyValueTextBox.Tag
+                ElseIf (gridView Is FileMetadataView AndAlso Not MetadataOptionsComboBox.Visible AndAlso Not String.IsNullOrEmpty(ValueTextBox.Tag)) Then
+                    gridView(3, rowIndex).Value = ValueTextBox.Tag
+                Else
+                    gridView(3, rowIndex).Value = fieldValue
+                End If
 
             ElseIf (fieldType = My.Resources.Hyperlink) Then
                 ' An empty Tag means the text was typed, and then it must contain
@@ -663,7 +670,9 @@ Partial Public Class MetadataOptionsDialog
         _taskSettings.Metadata.FileContentApprovalStatusComment = ""
         _taskSettings.Metadata.FolderContentApprovalStatus = MetadataContentApprovalStatusOptions.UseDefault
         _taskSettings.Metadata.FolderContentApprovalStatusComment = ""
-        _taskSettings.Metadata.FileContentApprovalStatusComment = ""
+        _taskSettings.Metadata.ImportFileCreatedBy = False
+        _taskSettings.Metadata.FileCreatedByOptions = MetadataSystemUserUpdateOptions.UseDefault
+        _taskSettings.Metadata.FileCreatedBy = ""
     End Sub
 
     Public Sub Load()
@@ -987,6 +996,15 @@ Partial Public Class MetadataOptionsDialog
                 dialog.Dispose()
                 dialog = Nothing
             End If
+            If (record IsNot Nothing) Then
+                record.Dispose()
+            End If
+            If (taxcount IsNot Nothing) Then
+                taxcount.Dispose()
+            End If
+            If (multiline IsNot Nothing) Then
+                multiline.Dispose()
+            End If
         End Try
     End Sub
 
@@ -1074,12 +1092,12 @@ Partial Public Class MetadataOptionsDialog
                                     Else
                                         MessageBox.Show(My.Resources.Value_CommasNeeded, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     End If
-                                ElseIf (info.FieldType.StartsWith(My.Resources.TaxonomyType)) Then
-                                    If (String.IsNullOrEmpty(ValueTextBox.Tag)) Then
-                                        AddMetadataEntries(info, FileMetadataView, fieldName, ValueTextBox.Text, internalName, ValueTextBox.Text)
-                                    Else
-                                        AddMetadataEntries(info, FileMetadataView, fieldName, ValueTextBox.Text, internalName, ValueTextBox.Tag)
-                                    End If
+                                Else
+                                    AddMetadataEntries(info, FolderMetadataView, fieldName, ValueTextBox.Text, internalName, ValueTextBox.Tag)
+                                End If
+                            ElseIf (info.FieldType.StartsWith(My.Resources.TaxonomyType)) Then
+                                If (String.IsNullOrEmpty(ValueTextBox.Tag)) Then
+                                    AddMetadataEntries(info, FolderMetadataView, fieldName, ValueTextBox.Text, internalName, ValueTextBox.Text)
                                 Else
                                     AddMetadataEntries(info, FolderMetadataView, fieldName, ValueTextBox.Text, internalName, ValueTextBox.Tag)
                                 End If
@@ -1295,10 +1313,11 @@ Partial Public Class MetadataOptionsDialog
 
                 If (_taskSettings.Metadata.ImportFileCreatedDate) Then
                     _taskSettings.Metadata.FileCreatedDateOptions = MetadataSystemDateUpdateOptions.UseSpecifiedDate
-                    ' The value is parsed with the invariant culture and read as UTC; for example,
-                    ' "2012-02-25 10:00" gives 10:00 UTC. A string that does not parse leaves
-                    ' createdDate at MinValue and the option falls back to UseDefault.
-                    If Not (DateTime.TryParse(columnValue, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, createdDate)) Then
+                    ' The value is parsed in the picker's current-culture format as local time and
+                    ' converted to UTC; other text is parsed with the invariant culture and read as
+                    ' UTC, for example "2012-02-25 10:00" gives 10:00 UTC. A string that does not
+                    ' parse leaves createdDate at MinValue and the option falls back to UseDefault.
+                    If Not (TryParseCreatedDate(columnValue, createdDate)) Then
                         _taskSettings.Metadata.FileCreatedDateOptions = MetadataSystemDateUpdateOptions.UseDefault
                     End If
                 Else
@@ -1316,7 +1335,7 @@ Partial Public Class MetadataOptionsDialog
 
                     _taskSettings.Metadata.FolderCreatedDateOptions = MetadataSystemDateUpdateOptions.UseSpecifiedDate
 
-                    If Not (DateTime.TryParse(columnValue, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, folderCreatedDate)) Then
+                    If Not (TryParseCreatedDate(columnValue, folderCreatedDate)) Then
                         _taskSettings.Metadata.FolderCreatedDateOptions = MetadataSystemDateUpdateOptions.UseDefault
                     End If
                 Else
@@ -1330,6 +1349,14 @@ Partial Public Class MetadataOptionsDialog
             ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.OptionMetadata, My.Resources.UpdateSystemCreatedDate, ex.Message)
         End Try
     End Sub
+
+    Private Function TryParseCreatedDate(ByVal value As String, ByRef result As DateTime) As Boolean
+        Dim pickerFormat As String = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern & My.Resources.Space_Slash_Space & CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+        If DateTime.TryParseExact(value, pickerFormat, CultureInfo.CurrentCulture, DateTimeStyles.AssumeLocal Or DateTimeStyles.AdjustToUniversal, result) Then
+            Return True
+        End If
+        Return DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, result)
+    End Function
 
 #End Region
 
@@ -1466,12 +1493,13 @@ Partial Public Class MetadataOptionsDialog
             If (isItem = True) Then
 
                 Select Case columnValue
-                    ' Default clears the comment. Rows replay in grid order, so an approver
-                    ' comment row above a Default approval row is wiped, while one below it
-                    ' survives.
+                    ' Default clears the comment only when no approver comment row has set it, so
+                    ' the result does not depend on the order of the rows.
                     Case My.Resources.Default
                         _taskSettings.Metadata.FileContentApprovalStatus = MetadataContentApprovalStatusOptions.UseDefault
-                        _taskSettings.Metadata.FileContentApprovalStatusComment = ""
+                        If (_taskSettings.Metadata.FileApproverCommentsOption <> MetadataApproverCommentOptions.UseSpecified) Then
+                            _taskSettings.Metadata.FileContentApprovalStatusComment = ""
+                        End If
                     ' Non-default statuses leave the comment as set. A value matching no case
                     ' keeps the UseDefault reset from InitializeMetadataValues.
                     Case My.Resources.Approved
@@ -1491,7 +1519,9 @@ Partial Public Class MetadataOptionsDialog
                 Select Case columnValue
                     Case My.Resources.Default
                         _taskSettings.Metadata.FolderContentApprovalStatus = MetadataContentApprovalStatusOptions.UseDefault
-                        _taskSettings.Metadata.FolderContentApprovalStatusComment = ""
+                        If (_taskSettings.Metadata.FolderApproverCommentsOption <> MetadataApproverCommentOptions.UseSpecified) Then
+                            _taskSettings.Metadata.FolderContentApprovalStatusComment = ""
+                        End If
                     Case My.Resources.Approved
                         _taskSettings.Metadata.FolderContentApprovalStatus = MetadataContentApprovalStatusOptions.Approved
                     Case My.Resources.Rejected
@@ -1514,7 +1544,7 @@ Partial Public Class MetadataOptionsDialog
         Try
             If (isItem = True) Then
                 ' The comment goes into the same ...Comment setting that a Default approval row
-                ' clears.
+                ' clears when no comment was specified.
                 _taskSettings.Metadata.FileApproverCommentsOption = MetadataApproverCommentOptions.UseSpecified
                 _taskSettings.Metadata.FileContentApprovalStatusComment = columnValue
             Else
@@ -1663,6 +1693,11 @@ Partial Public Class MetadataOptionsDialog
         ValueTextBox.Tag = String.Empty
     End Sub
 #End Region
+
+    Private Sub SpecifyValueTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SpecifyValueTextBox.TextChanged
+        ' As with ValueTextBox, a text change drops the names a picker left in Tag.
+        SpecifyValueTextBox.Tag = String.Empty
+    End Sub
 
 End Class
 End Namespace
