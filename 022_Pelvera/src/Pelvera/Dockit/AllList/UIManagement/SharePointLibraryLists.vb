@@ -98,12 +98,13 @@ Partial Public Class SharePointLibraryLists
 
                     _requestManager.SetCustomProxyTempFolder(TaskManager.TempFolderPath)
                     _web = _requestManager.GetSharePointWeb(_webUrl, errorOccurred, Nothing)
-                    _remoteObject = _web.GetRemoteObject(_webUrl, _objectType)
                     If _web IsNot Nothing Then
+                        _remoteObject = _web.GetRemoteObject(_webUrl, _objectType)
                         LibraryList.Enabled = True
                         AddSharePointLists()
                     Else
                         LibraryList.Enabled = False
+                        _connectProcessError = errorOccurred
                     End If
                 Case ConnectingSharpointList
                     processStatusUpdater.MarqueeStyle = True
@@ -118,10 +119,13 @@ Partial Public Class SharePointLibraryLists
         Catch exc As SharePointRemotingException
             If exc.InnerException Is Nothing Then
                 _connectProcessError = exc.Message
+            Else
+                _connectProcessError = exc.InnerException.Message
             End If
         Catch argExc As ArgumentException
 
             ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.ERROR_MODULE, My.Resources.ERROR_WHILE_CREATING_DIRECTORY, argExc.Message)
+            _connectProcessError = argExc.Message
 
         Catch ex As Exception
             _connectProcessError = ex.Message
@@ -134,6 +138,7 @@ Partial Public Class SharePointLibraryLists
         Try
             _remoteObject = _web.GetRemoteObject(_destinationURL, _objectType)
         Catch ex As Exception
+            _remoteObject = Nothing
             ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.ERROR_MODULE, My.Resources.ERROR_GET_REMOTE_DATA, ex.Message)
         End Try
 
