@@ -378,12 +378,14 @@ Namespace Pelvera.Dockit.AllList.UIManagement
         End Sub
 
         Private Sub WriteFolderAndItemOptions(ByVal settings As TaskSettings)
+            Dim taskRequired As Boolean = False
             Try
                 ' Folder and item options are shown only for actions other than Document and Both.
                 If Not settings.ActionType = BaseActionType.Document AndAlso Not settings.ActionType = BaseActionType.Both Then
                     StartParagraph()
                     WriteTableTitle(Constants.FolderAndItemOptions)
                     StartTable()
+                    taskRequired = True
                     If settings.FolderOptions.ProcessTopLevelOnly Then
                         AddTableRow(Constants.FolderOption, Constants.ItemsInTopLevelFolder)
                     Else
@@ -398,12 +400,15 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.SummaryExceptionMessage, Constants.SevenGroupOperation, ex.Message)
             Finally
-                EndTable()
-                EndParagraph()
+                If taskRequired Then
+                    EndTable()
+                    EndParagraph()
+                End If
             End Try
         End Sub
 
         Private Sub WriteUpdateConditions(ByVal settings As TaskSettings)
+            Dim taskRequired As Boolean = False
             Try
                 ' Update conditions are shown only when update rule settings exist and the action
                 ' is not Document.
@@ -413,6 +418,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     StartParagraph()
                     WriteTableTitle(Constants.MetadataConditionGroup)
                     StartTable()
+                    taskRequired = True
                     If updateRuleSettings.ApplyImportCondition Then
                         AddTableRow(Constants.HowMetadata, Constants.ApplyAllCriteriaMet)
                         Dim builder As New StringBuilder()
@@ -434,12 +440,15 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.MetadataConditonGroupOperation, Constants.EigthGroupOperation, ex.Message)
             Finally
-                EndTable()
-                EndParagraph()
+                If taskRequired Then
+                    EndTable()
+                    EndParagraph()
+                End If
             End Try
         End Sub
 
         Private Sub WriteDeleteConditions(ByVal settings As TaskSettings)
+            Dim taskRequired As Boolean = False
             Try
                 ' Delete conditions are shown only when delete rule settings exist and the action
                 ' is neither Update nor Metadata.
@@ -449,6 +458,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     StartParagraph()
                     WriteTableTitle(Constants.MetadataConditionGroup)
                     StartTable()
+                    taskRequired = True
                     If deleteRuleSettings.ApplyImportCondition Then
                         AddTableRow(Constants.HowMetadata, Constants.ApplyAllCriteriaMet)
                         Dim builder As New StringBuilder()
@@ -468,8 +478,10 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.MetadataConditonGroupOperation, Constants.NinthGroupOperation, ex.Message)
             Finally
-                EndTable()
-                EndParagraph()
+                If taskRequired Then
+                    EndTable()
+                    EndParagraph()
+                End If
             End Try
         End Sub
 
