@@ -106,6 +106,7 @@ Partial Public Class TaxonomySearchDialog
 
                             '< Progress Update >
                             processStatusUpdater.OnProcessStatusUpdate(Constants.addingTermsStatusLabel, CInt(i / length * 100))
+                            i += 1
 
                             'Add new row
                             'TDI:DT37645 - This takes the TermPath from the objects and adds terms by default to the guid row, else term will be displayed with its path which is wrong
@@ -137,7 +138,7 @@ Partial Public Class TaxonomySearchDialog
                     processStatusUpdater.OnProcessStatusUpdate(Constants.addingTermsStatusLabel, 100)
                 Else
                     ' With no matches, a single placeholder row holds the not-found text in the
-                    ' label column and an empty path. Selecting it enables OK like any other row.
+                    ' label column and an empty path. Selecting it leaves OK disabled.
                     Dim term As New DataGridViewRow
                     term.CreateCells(TermRecordsDatagridView, Constants.labelTermNotFoundError, "")
                     term.Tag = Constants.labelTermNotFoundError
@@ -182,6 +183,7 @@ Partial Public Class TaxonomySearchDialog
 
                             '< Progress Update >
                             processStatusUpdater.OnProcessStatusUpdate(Constants.addingTermsStatusLabel, CInt(i / length * 100))
+                            i += 1
 
                             'Add new row
                             'TDI:DT37645 - This takes the TermPath from the objects and adds terms by default to the guid row, else term will be displayed with its path which is wrong
@@ -279,8 +281,8 @@ Partial Public Class TaxonomySearchDialog
 
     Private Sub TermRecordsDatagridView_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TermRecordsDatagridView.SelectionChanged
         ' OK starts disabled in the designer and becomes enabled only while at least one row is
-        ' selected.
-        OKButton.Enabled = TermRecordsDatagridView.SelectedRows.Count > 0
+        ' selected that is not the not-found placeholder row.
+        OKButton.Enabled = TermRecordsDatagridView.SelectedRows.Count > 0 AndAlso Not Constants.labelTermNotFoundError.Equals(TermRecordsDatagridView.SelectedRows(0).Tag)
     End Sub
 
     Private Delegate Function AddItem(ByVal item As ListViewItem) As ListViewItem
