@@ -168,7 +168,7 @@ Public Class UpdateConditionsDialog
             _columnCollection.Add(New FieldInfo(DisplayText.Created, DisplayText.BuiltIn, DisplayText.Created, FieldType.DisplayDateTime))
             _columnCollection.Add(New FieldInfo(DisplayText.HasCopySource, DisplayText.BuiltIn, DisplayText.HasCopySource, FieldType.DisplayBoolean))
             'Identifying XPlica metadata
-            If _connectedList.XplicaFieldExists = 1 Then
+            If _connectedList IsNot Nothing AndAlso _connectedList.XplicaFieldExists = 1 Then
                 _columnCollection.Add(New FieldInfo(DisplayText.Name, DisplayText.Xplica, DisplayText.Name, FieldType.SingleLineText, True, False))
                 _columnCollection.Add(New FieldInfo(DisplayText.CheckedOut, DisplayText.Xplica, DisplayText.CheckedOut, FieldType.DisplayBoolean))
             Else
@@ -767,6 +767,7 @@ Public Class UpdateConditionsDialog
                         _connectedList.Dispose()
                         _connectedList = Nothing
                     End If
+                    _remoteObject = Nothing
                     Dim switchMessage As String = ""
                     _requestManager = New RequestManager(_credentials, RequestParityProvider.GetRequestParity(), _taskSettings.DestinationSite.Authentication, _taskSettings.DestinationSite.Provider)
 
