@@ -130,6 +130,7 @@ Public Class ColumnMapping
                 processStatusUpdater.StartProcess(Me, "UpdateColumnMapping", Me.columnMappingCombo.SelectedItem)
                 Me.IsDirty = True
                 _isTemplatSelection = False
+                _isTemplateEditedAndDropDownSelected = False
 
             End If
 
@@ -164,21 +165,23 @@ Public Class ColumnMapping
                 If Not ValidateControls() = True Then
                     Return
                 End If
+                Cursor.Current = Cursors.WaitCursor
+                'Save all the columns to the template
+                SaveColumnMappingTemplate(templateName)
                 With Me.columnMappingCombo
                     ' Saving over an existing name keeps a single entry in the template combo.
                     If Not .Items.Contains(templateName) Then
                         .Items.Add(templateName)
                     End If
                 End With
-                Cursor.Current = Cursors.WaitCursor
-                'Save all the columns to the template
-                SaveColumnMappingTemplate(templateName)
                 MessageBox.Show("Column mapping template - " + templateName + " created successfully.", "Column Mapping", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Cursor.Current = Cursors.Default
                 End If
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ColumnMapping", "Click handler for save as control.", ex.Message)
+            Cursor.Current = Cursors.Default
+            MessageBox.Show("Column mapping template could not be saved.", "Column Mapping", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
             Me.IsDirty = True
         End Try
@@ -703,14 +706,17 @@ Public Class ColumnMapping
 
     ''' <summary>
     ''' This fills the template list, then builds the rows for the task's stored template name.
-    ''' Selecting item 0 does not rebuild the rows by itself, because _OffWindowUpdate is still
-    ''' False during Load.
+    ''' Selecting that template (or item 0) does not rebuild the rows by itself, because
+    ''' _OffWindowUpdate is still False during Load.
     ''' </summary>
     Private Sub LoadColumns()
         Try
             Dim index As Integer
             processStatusUpdater.StartProcess(Me, "LoadAllColumns", Nothing)
             Me.ColumnMappingPanel.Enabled = True
+            If Not String.IsNullOrEmpty(m_TaskSettings.Lookup.TemplateName) AndAlso Me.columnMappingCombo.Items.Contains(m_TaskSettings.Lookup.TemplateName) Then
+                index = Me.columnMappingCombo.Items.IndexOf(m_TaskSettings.Lookup.TemplateName)
+            End If
             Me.columnMappingCombo.SelectedIndex = index
             processStatusUpdater.StartProcess(Me, "UpdateColumnMapping", m_TaskSettings.Lookup.TemplateName)
 
@@ -758,6 +764,9 @@ Public Class ColumnMapping
             If _OffWindowUpdate Then
                 GridView.LockWindowUpdate(Me.ColumnMappingContainer.Handle)
             End If
+            For Each oldControl As Control In Me.ControlPanel.Controls.Cast(Of Control)().ToArray()
+                oldControl.Dispose()
+            Next
             Me.ControlPanel.Controls.Clear()
             _mappedColumnsList.Clear()
             If (templateName Is Nothing Or String.IsNullOrEmpty(templateName)) Then
@@ -1313,6 +1322,9 @@ Public Class ColumnMapping
             Me.txtAlternateValue = New TextBox
             Me.btnUpdater = New Button
 
+            Do While Me.ControlPanel.Controls.ContainsKey("cbotarget" + CStr(counter))
+                counter = counter + 1
+            Loop
             Me.cboSourceColumns.Name = "cbosource" + CStr(counter)
             Me.cboTargetColumns.Name = "cbotarget" + CStr(counter)
             Me.txtAlternateValue.Name = "txtalternate" + CStr(counter)
@@ -1543,6 +1555,7 @@ Public Class ColumnMapping
             _mappingSettings.Save()
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ColumnMapping.SaveColumnMappingTemplate", "Saving column mapping templates", ex.Message)
+            Throw
         End Try
 
 
@@ -1836,7 +1849,7 @@ Public Class ColumnMapping
                     End If
 
                     If exist IsNot Nothing Then
-                        For Each item As String In exist
+                        For Each item As String In New List(Of String)(DirectCast(exist, IEnumerable(Of String)))
                             If Not item = TaskManager.DEFAULT_TEMPLATE Then
                                 Me.columnMappingCombo.Items.Remove(item)
                             End If
@@ -1893,13 +1906,12 @@ Public Class ColumnMapping
                     For Each template As String In columnMappingTemplates
                         Dim dirInfo As New System.IO.FileInfo(template)
                         ' "Default2" is placed directly after the default template, and other
-                        ' folders follow in directory order. Names pass through
-                        ' GetFileNameWithoutExtension, so a folder named "Site.Docs" is listed as
-                        ' "Site".
+                        ' folders follow in directory order. Names are listed whole, so a folder
+                        ' named "Site.Docs" is listed as "Site.Docs".
                         If String.Equals(dirInfo.Name, "Default2", StringComparison.InvariantCultureIgnoreCase) Then
-                            Me.columnMappingCombo.Items.Insert(1, System.IO.Path.GetFileNameWithoutExtension(dirInfo.Name))
+                            Me.columnMappingCombo.Items.Insert(1, dirInfo.Name)
                         Else
-                            Me.columnMappingCombo.Items.Add(System.IO.Path.GetFileNameWithoutExtension(dirInfo.Name))
+                            Me.columnMappingCombo.Items.Add(dirInfo.Name)
                         End If
                     Next
                 End If
