@@ -185,6 +185,7 @@ Public Class MappingOptions
         DataFileViewerDialog.RowCount = _totalRecordCount
         DataFileViewerDialog.DataFilePageReader = _taskSettings.Lookup
         DataFileViewerDialog.ShowDialog()
+        DataFileViewerDialog.Dispose()
         Me.FindForm.Refresh()
     End Sub
     Private Sub cmdClear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClear.Click
@@ -249,10 +250,10 @@ Public Class MappingOptions
                 ssoPanel.Visible = False
 
             ElseIf _taskSettings.ActionType = BaseActionType.ManageItems Then
-                AllowFillinPanel.Visible = False
+                AllowFillinPanel.Visible = True
                 DateTimePanel.Visible = False
                 AttachmentPanel.Visible = False
-                ReferencePanel.Visible = False
+                ReferencePanel.Visible = True
                 ActionPanel.Visible = True
                 ssoPanel.Visible = False
 
