@@ -91,9 +91,19 @@ Public Class MappingTemplates
     Private Sub btnManageTemplates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnManageTemplates.Click
         Dim taskwizardobject As LibraryTaskWizard = ParentForm
         taskwizardobject.WizardBaseObject.TemplateMgr.Launch(0, 0)
+        Dim userName As String = cboUserMapping.Text
+        Dim domainName As String = cboDomainMapping.Text
         ' The template lists are reloaded after the template manager runs, so added or removed
-        ' template files appear in the combos.
+        ' template files appear in the combos. The earlier choices are selected again if still present.
         processStatusUpdater.StartProcess(Me, ProcessLoadTemplate)
+        Dim select_Index As Integer = cboUserMapping.FindStringExact(userName)
+        If select_Index > 0 Then
+            cboUserMapping.SelectedIndex = select_Index
+        End If
+        select_Index = cboDomainMapping.FindStringExact(domainName)
+        If select_Index > 0 Then
+            cboDomainMapping.SelectedIndex = select_Index
+        End If
     End Sub
 
 #End Region
