@@ -148,15 +148,15 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews
         End Function
         ''' <summary>
         ''' When isContainsRequired is True, only the multiline Contains operator is offered. When
-        ''' isRelationalOperatorsRequired is False, =, &lt;&gt;, &lt; and &gt; are dropped, but
+        ''' isRelationalOperatorsRequired is False, &lt; and &gt; are dropped, but =, &lt;&gt;,
         ''' &lt;= and &gt;= are still offered.
         ''' </summary>
         Private Sub LoadOperators(Optional ByVal isLikeRequired As Boolean = True, Optional ByVal isRelationalOperatorsRequired As Boolean = True, Optional ByVal isContainsRequired As Boolean = False)
             OperatorCombo.Items.Clear()
             If Not isContainsRequired Then
+                OperatorCombo.Items.Add(Resources.EqualToOperator)
+                OperatorCombo.Items.Add(Resources.IsNotequalToOperator)
                 If isRelationalOperatorsRequired Then
-                    OperatorCombo.Items.Add(Resources.EqualToOperator)
-                    OperatorCombo.Items.Add(Resources.IsNotequalToOperator)
                     OperatorCombo.Items.Add(Resources.LessthanOperator)
                     OperatorCombo.Items.Add(Resources.GreaterthanOperator)
                 End If
@@ -682,8 +682,8 @@ exitloop:
                     Dim internalValue As String = ruleInfo.InternalRule
                     ' A bracket is removed only from the position AddLeftRightParan puts one:
                     ' index 0 for the first row, index 4 for later rows, or the final character
-                    ' for a close bracket. The check is made on InternalRule, and the same
-                    ' position is cut from DisplayRule.
+                    ' for a close bracket. The check is made on InternalRule, where a sub-rule row
+                    ' holds only its brackets, and the matching position is cut from DisplayRule.
                     If operateLeftParan Then
                         If selectedIndex = 0 Then
                             If (internalValue.StartsWith(Resources.BracketStartText)) Then
@@ -691,13 +691,18 @@ exitloop:
                                 internalValue = internalValue.Substring(1)
                             End If
                         Else
-                            If (internalValue.IndexOf(Resources.BracketStartText, 4, 1) <> -1) Then
+                            If ruleInfo.SubRule IsNot Nothing Then
+                                If internalValue.Contains(Resources.BracketStartText) Then
+                                    displayValue = displayValue.Substring(0, 4) + displayValue.Substring(5)
+                                    internalValue = internalValue.Remove(internalValue.IndexOf(Resources.BracketStartText), 1)
+                                End If
+                            ElseIf (internalValue.IndexOf(Resources.BracketStartText, 4, 1) <> -1) Then
                                 displayValue = displayValue.Substring(0, 4) + displayValue.Substring(5)
                                 internalValue = internalValue.Substring(0, 4) + internalValue.Substring(5)
                             End If
                         End If
                     Else
-                        If internalValue.EndsWith(Resources.BracketEndText) Then
+                        If internalValue.EndsWith(Resources.BracketEndText) AndAlso displayValue.EndsWith(Resources.BracketEndText) Then
                             displayValue = displayValue.Substring(0, displayValue.Length - 1)
                             internalValue = internalValue.Substring(0, internalValue.Length - 1)
                         End If
@@ -727,6 +732,9 @@ exitloop:
                     ElseIf rulInfo.InternalRule.StartsWith(Resources.OrText) Then
                         rulInfo.InternalRule = rulInfo.InternalRule.Substring(4)
                         rulInfo.DisplayRule = rulInfo.DisplayRule.Substring(4)
+                    ElseIf rulInfo.SubRule IsNot Nothing AndAlso Not String.IsNullOrEmpty(rulInfo.SubRule.Relation) Then
+                        rulInfo.DisplayRule = rulInfo.DisplayRule.Substring(4)
+                        rulInfo.SubRule.Relation = ""
                     End If
                     'by default select the first item
                     RulesList.Items.Item(0) = rulInfo
@@ -874,10 +882,11 @@ exitloop:
         End Enum
 
         Private Sub AddFieldsButton_Click(sender As Object, e As EventArgs) Handles AddFieldsButton.Click
-            Dim dialog As New AddFieldsDialog(_taskSettings)
-            If dialog.ShowDialog() = DialogResult.OK Then
-                GroupingComboInitialization(_taskSettings)
-            End If
+            Using dialog As New AddFieldsDialog(_taskSettings)
+                If dialog.ShowDialog() = DialogResult.OK Then
+                    GroupingComboInitialization(_taskSettings)
+                End If
+            End Using
         End Sub
         ''TASK-12879-issue 8
         Private Sub OperatorCombo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles OperatorCombo.SelectedIndexChanged
@@ -995,7 +1004,7 @@ exitloop:
                     ValueDate.Visible = True
                     Label3.Text = Resources.CriteriaOptionText
                 ElseIf columnDisplayname = ContentTypeKey Or columnDisplayname = UpdatedStatusKey Then
-                    ' With both flags False, LoadOperators leaves only <= and >= for these fields,
+                    ' With both flags False, LoadOperators leaves only =, <>, <= and >= for these fields,
                     ' since the Empty/IsNull pair is excluded for them by name.
                     LoadOperators(False, False)
                     ValueDate.Visible = False
