@@ -207,7 +207,6 @@ Public Class DestinationSitePage
                 Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bbl, ex.Message)
             Finally
                 Cursor.Current = Cursors.Default
-                MyBase.Load()
             End Try
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bbl, ex.Message)
@@ -715,7 +714,10 @@ Public Class DestinationSitePage
             Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bvu, ex.Message)
         Finally
             If wizardState IsNot Nothing Then wizardState = Nothing
-            If ruleEditor IsNot Nothing Then ruleEditor = Nothing
+            If ruleEditor IsNot Nothing Then
+                ruleEditor.Dispose()
+                ruleEditor = Nothing
+            End If
         End Try
     End Sub
     Private Sub ShowMetadataDetails()
@@ -748,7 +750,10 @@ Public Class DestinationSitePage
             Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bvs, ex.Message)
         Finally
             If wizardState IsNot Nothing Then wizardState = Nothing
-            If detailsDialog IsNot Nothing Then detailsDialog = Nothing
+            If detailsDialog IsNot Nothing Then
+                detailsDialog.Dispose()
+                detailsDialog = Nothing
+            End If
         End Try
     End Sub
 
