@@ -290,7 +290,7 @@ Partial Class ExportTaskPage
         'cmbDayOfWeek
         '
         Me.cmbDayOfWeek.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbDayOfWeek.Items.AddRange(New Object() {"Sunday", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Day"})
+        Me.cmbDayOfWeek.Items.AddRange(New Object() {"Sunday", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Day"})
         Me.cmbDayOfWeek.Location = New System.Drawing.Point(172, 44)
         Me.cmbDayOfWeek.Name = "cmbDayOfWeek"
         Me.cmbDayOfWeek.Size = New System.Drawing.Size(116, 21)
@@ -328,10 +328,12 @@ Partial Class ExportTaskPage
         '
         Me.nudMonthDay.Location = New System.Drawing.Point(64, 20)
         Me.nudMonthDay.Maximum = New Decimal(New Integer() {31, 0, 0, 0})
+        Me.nudMonthDay.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.nudMonthDay.Name = "nudMonthDay"
         Me.nudMonthDay.Size = New System.Drawing.Size(56, 21)
         Me.nudMonthDay.TabIndex = 1
         Me.nudMonthDay.Tag = "31"
+        Me.nudMonthDay.Value = New Decimal(New Integer() {1, 0, 0, 0})
         '
         'optDay
         '
