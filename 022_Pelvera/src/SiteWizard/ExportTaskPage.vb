@@ -363,6 +363,7 @@ Partial Public Class ExportTaskPage
             _todosTaskSettings.ScheduleSettings.HasPasswordChanged = True
             frmPasswordSetting.DoDataExchange(False)
         End If
+        frmPasswordSetting.Dispose()
         frmPasswordSetting = Nothing
     End Sub
 
@@ -377,6 +378,7 @@ Partial Public Class ExportTaskPage
             frmAdvancedSetting.DoDataExchange(False)
             setScheduleDescription()
         End If
+        frmAdvancedSetting.Dispose()
         frmAdvancedSetting = Nothing
     End Sub
 
@@ -388,6 +390,7 @@ Partial Public Class ExportTaskPage
             frmMonthSetting.DoDataExchange(False)
             setScheduleDescription()
         End If
+        frmMonthSetting.Dispose()
         frmMonthSetting = Nothing
     End Sub
     Private Sub chkDays_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkSun.CheckedChanged, chkWed.CheckedChanged, chkTue.CheckedChanged, chkThu.CheckedChanged, chkSat.CheckedChanged, chkMon.CheckedChanged, chkFri.CheckedChanged
