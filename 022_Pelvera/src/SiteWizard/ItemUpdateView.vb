@@ -225,7 +225,6 @@ Namespace SiteWizard
                     "DocumentsAndFoldersSelectionWizardPage", "An error occurred while loading.", ex.Message)
                 Finally
                     Cursor.Current = Cursors.Default
-                    MyBase.Load()
                     ' Marking the page dirty makes the first Delete Items click reconnect.
                     Me.IsDirty = True
                 End Try
@@ -330,9 +329,9 @@ Namespace SiteWizard
             Me.m_SourceTree.SourceUrlTag = ""
 
             Me.CheckSiteConnectivity(Nothing, "Connecting to SharePoint site")
-            ' Only WebServiceErrorMessage decides the result. An ApplicationException is recorded
-            ' in WebServiceErrorException and does not make this return False.
-            If String.IsNullOrEmpty(Me.WebServiceErrorMessage) Then
+            ' WebServiceErrorMessage and the connected web decide the result. An ApplicationException
+            ' is recorded in WebServiceErrorException and makes this return False only when no web is connected.
+            If String.IsNullOrEmpty(Me.WebServiceErrorMessage) AndAlso Me.m_Web IsNot Nothing Then
                 Me.m_SourceTree.IsDirty = True
                 Return True
             Else
@@ -600,6 +599,7 @@ Namespace SiteWizard
                 End If
 
                 If Not ruleEditor Is Nothing Then
+                    ruleEditor.Dispose()
                     ruleEditor = Nothing
                 End If
             End Try
@@ -641,6 +641,7 @@ Namespace SiteWizard
                     wizardBaseObject = Nothing
                 End If
                 If Not newMetadata Is Nothing Then
+                    newMetadata.Dispose()
                     newMetadata = Nothing
                 End If
             End Try
