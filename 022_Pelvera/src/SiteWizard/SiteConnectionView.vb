@@ -287,8 +287,8 @@ Namespace SiteWizard
 
                     Dim profileName As String = ProfileList.Text
                     profilePassword = PasswordTextBox.Text
-                    ' The placeholder means no new password was typed, so the one kept from
-                    ' Validate is stored instead.
+                    ' The placeholder means no new password was typed, so an existing profile keeps
+                    ' its stored password and a new one gets the one kept from Validate.
                     If String.Compare(constAlterPassword, PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0 Then
                         profilePassword = DestinationSitePassword
                     Else
@@ -297,7 +297,9 @@ Namespace SiteWizard
                     ' This updates an existing profile or adds a new one. LoadUserContext then
                     ' refreshes the list so the saved profile appears.
                     If CredentialHelpers.CredentialStore.Exists(profileName) Then
-                        CredentialHelpers.CredentialStore.Update(profileName, profilePassword)
+                        If String.Compare(constAlterPassword, PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
+                            CredentialHelpers.CredentialStore.Update(profileName, profilePassword)
+                        End If
                     Else
                         CredentialHelpers.CredentialStore.Add(profileName, profilePassword)
                     End If
