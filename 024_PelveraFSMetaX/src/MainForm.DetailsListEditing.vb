@@ -272,7 +272,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub BrowseMetadataFolder(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
-        Dim objfolderbrowserdialog As New FolderBrowserDialog()
+        Using objfolderbrowserdialog As New FolderBrowserDialog()
         Dim fileNames() As String
         If objfolderbrowserdialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Try
@@ -286,6 +286,7 @@ Partial Public Class MainForm
                 MetadataFolderPathTextBox.SelectionLength = 0
             End Try
         End If
+        End Using
     End Sub
 
     Private Sub RemoveSelectedProperties(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveCustomPropertyButton.Click
