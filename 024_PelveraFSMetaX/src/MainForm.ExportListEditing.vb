@@ -415,7 +415,7 @@ Partial Public Class MainForm
 
             If _favorites.Extensions.Item(i).FileExtension = FileTypeComboBox.Text Then
                 For x = 0 To _favorites.Extensions.Item(i).FileExtensionProperties.Count - 1
-                    If _favorites.Extensions.Item(i).FileExtensionProperties.Item(x) = _editingItemText Then
+                    If _favorites.Extensions.Item(i).FileExtensionProperties.Item(x) = _editingItemText AndAlso Not String.IsNullOrEmpty(e.Label) Then
 
                         _favorites.Extensions.Item(i).FileExtensionProperties.Item(x) = _favorites.Extensions.Item(i).FileExtensionProperties.Item(x) & App.StringTable.aco() & e.Label
 
