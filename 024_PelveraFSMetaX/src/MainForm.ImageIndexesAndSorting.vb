@@ -177,7 +177,7 @@ Partial Public Class MainForm
                                                App.StringTable.mc(), App.StringTable.md()})
                 Dim setiprop(lstprop.Count - 1) As ListViewItem
                 For itmcnt As Integer = 0 To lstprop.Count - 1
-                    setiprop(itmcnt) = New ListViewItem(lstprop.Item(itmcnt).ToString, ImageIndexTag.url)
+                    setiprop(itmcnt) = New ListViewItem(lstprop.Item(itmcnt).ToString, ImageIndexTag.mht)
                 Next
                 Return setiprop
 
