@@ -255,6 +255,11 @@ Partial Public Class MainForm
                     ' GetFiles throws for a folder that cannot be listed. That case is caught
                     ' by the inner handler, which reports the name as invalid.
                     FileContent = Directory.GetFiles(folderName)
+                    ' A trailing separator is removed before any row is compared, so every
+                    ' folder is stored without it. A drive root keeps it.
+                    If folderName.EndsWith(FolderSeparator) AndAlso Path.GetPathRoot(folderName) <> folderName Then
+                        folderName = folderName.Remove(folderName.Length - 1)
+                    End If
 
                     ' If the SelectFile item in the listview contains no items then this "if" 
                     ' condition will be ignored 
@@ -272,12 +277,6 @@ Partial Public Class MainForm
                                 sin = False
                             Else
                                 folderNamePath = FoldersDataGridView.Rows(count).Cells(FolderNameColumn.Name).Value.ToString
-                                ' A trailing separator is removed only when some row holds a
-                                ' value to compare with. The first folder added to an empty
-                                ' grid is stored as typed.
-                                If folderName.EndsWith(FolderSeparator) Then
-                                    folderName = folderName.Remove(folderName.Length - 1)
-                                End If
 
 
                                 ' if the value in the item is same as the duplicate value , then 
@@ -515,11 +514,12 @@ Partial Public Class MainForm
                                 'gets validated for the invalid characters.
                                 Err.Clear()
                                 If Err.Number = vbEmpty Then
+                                    Dim sheetExists As Boolean = OpenXmlManager.IssheetExists(Path.Combine(_outputFolder, FileBaseName & FileExtensionSeparator & FileExtension2.ToLower), _sheetName)
                                     If Err.Number = vbEmpty Then
                                         ' A sheet name already in the existing workbook blocks
                                         ' the export. The sheet name controls are enabled
                                         ' again so the user can type a different one.
-                                        If OpenXmlManager.IssheetExists(Path.Combine(_outputFolder, FileBaseName & FileExtensionSeparator & FileExtension2.ToLower), _sheetName) = True Then
+                                        If sheetExists = True Then
                                             allowExecute = False
                                             SheetNameTextBox.Enabled = True
                                             SheetNameLabel.Enabled = True
