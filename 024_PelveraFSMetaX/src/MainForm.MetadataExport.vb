@@ -75,7 +75,7 @@ Partial Public Class MainForm
                     ' isDTBCreated is set to False just above, so the column setup always runs.
                     If Not isDTBCreated Then
                         'Adding column
-                        MetadataHandler.PropertyTable.Columns.Add(My.Resources._iName)
+                        If Not MetadataHandler.PropertyTable.Columns.Contains(My.Resources._iName) Then MetadataHandler.PropertyTable.Columns.Add(My.Resources._iName)
 
                         _customPropertyName = ""
 
@@ -83,7 +83,7 @@ Partial Public Class MainForm
                             'Iterating the values
                             For Itr As Integer = 0 To MetadataHandler._specificProperties.Length - 1
                                 'Check the property table is contains the specific properties and its property value
-                                If Not MetadataHandler.PropertyTable.Columns.Contains(MetadataHandler._specificProperties(Itr)) OrElse Not MetadataHandler.PropertyTable.Columns.Contains(My.Resources._replyOpenDoubleQuotes & MetadataHandler._specificProperties(Itr).Trim & My.Resources._replyClosedDoubleQuotes) Then
+                                If Not MetadataHandler.PropertyTable.Columns.Contains(MetadataHandler._specificProperties(Itr).Trim) AndAlso Not MetadataHandler.PropertyTable.Columns.Contains(My.Resources._replyOpenDoubleQuotes & MetadataHandler._specificProperties(Itr).Trim & My.Resources._replyClosedDoubleQuotes) Then
                                     'Adding values to property table
                                     MetadataHandler.PropertyTable.Columns.Add(MetadataHandler._specificProperties(Itr).Trim)
                                 Else
@@ -107,10 +107,9 @@ Partial Public Class MainForm
                             For parseProp As Integer = 0 To MetadataHandler._specificProperties.Length - 1
                                 'Check the property table is contains the specific properties and its property value
                                 If Not MetadataHandler.PropertyTable.Columns.Contains(MetadataHandler._specificProperties(parseProp)) OrElse Not MetadataHandler.PropertyTable.Columns.Contains(My.Resources._replyOpenDoubleQuotes & MetadataHandler._specificProperties(parseProp).Trim & My.Resources._replyClosedDoubleQuotes) Then
-                                    ' The offset of one relies on the first loop having added one
-                                    ' column per property, in the same order, after the name
-                                    ' column.
-                                    dr1(parseProp + 1) = MetadataHandler._specificProperties(parseProp).Trim
+                                    ' The cell is found by the column name that the first loop
+                                    ' added for this property.
+                                    dr1(MetadataHandler._specificProperties(parseProp).Trim) = MetadataHandler._specificProperties(parseProp).Trim
                                 Else
                                     'Writing the information to the error log
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources._message, My.Resources._streamMetadata, My.Resources.dupliacteColumn, MetadataHandler._specificProperties(parseProp))
@@ -121,15 +120,13 @@ Partial Public Class MainForm
                             MetadataHandler.PropertyTable.Rows.Add(dr1)
                         End If
 
-                        ' Err is cleared right before this check, so only a failure raised between
-                        ' the two statements would be logged here.
-                        Err.Clear()
                         'Checking whether error is occured
                         If Err.Number <> 0 Then
-                            'Clearing errors if any
-                            Err.Clear()
+                            _isErrorOccured = True
                             'Writing information to the error log
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources._message, My.Resources._streamMetadata, My.Resources._errorWritingDataTable, Err.Number, Err.Description)
+                            'Clearing errors if any
+                            Err.Clear()
                             'Setting focus on control
                             SheetNameTextBox.Focus()
                         End If
@@ -145,7 +142,12 @@ Partial Public Class MainForm
                         processStatusUpdater.StartProcess(Me, My.Resources._metadataFileCreationStarted, Nothing)
                         ' The table is written with _sheetName as the sheet name, to the path
                         ' logged on entry.
+                        Err.Clear()
                         OpenXmlManager.Write(IO.Path.Combine(_outputFolder, OutputPath & My.Resources._fstExtn & ExportFileName.ToLower.ToString()), _sheetName, MetadataHandler.PropertyTable)
+                        If Err.Number <> 0 Then
+                            recurseStatus = Err.Description
+                            Err.Clear()
+                        End If
                         'Raising error if error happened
                         If Not String.IsNullOrEmpty(recurseStatus) Then
                             MessageBox.Show(My.Resources._error & recurseStatus, Product.FullName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -308,12 +310,12 @@ Partial Public Class MainForm
                         If Err.Number <> 0 Then
                             'Displaying errors if any
                             MessageBox.Show(Err.Description)
-                            'Clearing errors if any
-                            Err.Clear()
                             'Displaying message box
                             MessageBox.Show(My.Resources._errorPrefix & Err.Description, Product.FullName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             'Writing information to the error log
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources._message, My.Resources._metadataFileCheck, My.Resources._errorWritingDataTable, Err.Number, Err.Description)
+                            'Clearing errors if any
+                            Err.Clear()
                             'Setting focus to control
                             SheetNameTextBox.Focus()
                         End If
@@ -566,8 +568,9 @@ Partial Public Class MainForm
             Dim aryFileInfo As ArrayList = New ArrayList()
 
             ' When the list view has items, the file types come from its group headers, with
-            ' leading spaces trimmed and duplicates dropped. Otherwise the stored list of all
-            ' types is used.
+            ' leading spaces trimmed and duplicates dropped. General (image 46) and custom (image
+            ' 47) properties name no file type; when only those are chosen, all files are taken.
+            ' Otherwise the stored list of all types is used.
             If DetailsListView.Items.Count > 0 Then
                 'For loop used to add the property groups to the arraylist aryFileInfo
                 'Declaring
@@ -575,11 +578,12 @@ Partial Public Class MainForm
                 'Setting the loop
                 For i4 = 0 To DetailsListView.Items.Count - 1
                     'Checking the value of ListView's index checked or not checked
-                    If Not aryFileInfo.Contains(CType(DetailsListView.Items(i4).Group.Header, String).TrimStart()) Then
+                    If DetailsListView.Items(i4).ImageIndex < 46 AndAlso Not aryFileInfo.Contains(CType(DetailsListView.Items(i4).Group.Header, String).TrimStart()) Then
                         'Adding into an arraylist
                         aryFileInfo.Add(CType(DetailsListView.Items(i4).Group.Header, String).TrimStart())
                     End If
                 Next
+                If aryFileInfo.Count = 0 Then aryFileInfo.Add(My.Resources._allFilesType)
                 'Setting the file type list
                 _allFiles = aryFileInfo
             Else
@@ -601,10 +605,9 @@ Partial Public Class MainForm
                 Else
                     _currentIndex = i2
                     'Adding range of values
-                    arr.AddRange(_diSourceDir.GetFiles())
+                    arr.AddRange(Array.FindAll(_diSourceDir.GetFiles(), AddressOf GetProperType))
                     Array.Resize(_objSFiles, arr.Count)
                     arr.CopyTo(_objSFiles)
-                    Exit For
                 End If
             Next
 
