@@ -21,7 +21,7 @@ Partial Public Class MainForm
                 ' reference. Later batches are copied in after IsNotExcluded removes unwanted
                 ' entries.
                 If _metadataExtractor.doc.Count > 0 Then
-                    _currentList = _metadataExtractor.doc
+                    _currentList = New ArrayList(_metadataExtractor.doc)
                     ' FindAll works on an Object array copy, so metadataList itself is not
                     ' changed by the filter.
                     _metadataExtractor.doc.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
@@ -32,7 +32,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.docx)
                 If _metadataExtractor.docx.Count > 0 Then
-                    _currentList = _metadataExtractor.docx
+                    _currentList = New ArrayList(_metadataExtractor.docx)
                     _metadataExtractor.docx.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.docx = metadataList
@@ -41,7 +41,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.xls)
                 If _metadataExtractor.xls.Count > 0 Then
-                    _currentList = _metadataExtractor.xls
+                    _currentList = New ArrayList(_metadataExtractor.xls)
                     _metadataExtractor.xls.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.xls = metadataList
@@ -50,7 +50,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.xlsx)
                 If _metadataExtractor.xlsx.Count > 0 Then
-                    _currentList = _metadataExtractor.xlsx
+                    _currentList = New ArrayList(_metadataExtractor.xlsx)
                     _metadataExtractor.xlsx.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.xlsx = metadataList
@@ -58,7 +58,7 @@ Partial Public Class MainForm
                 _currentList.Clear()
             Case CStr(ExtractType.ppt)
                 If _metadataExtractor.ppt.Count > 0 Then
-                    _currentList = _metadataExtractor.ppt
+                    _currentList = New ArrayList(_metadataExtractor.ppt)
                     _metadataExtractor.ppt.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.ppt = metadataList
@@ -68,7 +68,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.pptx)
                 If _metadataExtractor.pptx.Count > 0 Then
-                    _currentList = _metadataExtractor.pptx
+                    _currentList = New ArrayList(_metadataExtractor.pptx)
                     _metadataExtractor.pptx.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.pptx = metadataList
@@ -77,7 +77,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.emf)
                 If _metadataExtractor.emf.Count > 0 Then
-                    _currentList = _metadataExtractor.emf
+                    _currentList = New ArrayList(_metadataExtractor.emf)
                     _metadataExtractor.emf.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.emf = metadataList
@@ -86,7 +86,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.wmf)
                 If _metadataExtractor.wmf.Count > 0 Then
-                    _currentList = _metadataExtractor.wmf
+                    _currentList = New ArrayList(_metadataExtractor.wmf)
                     _metadataExtractor.wmf.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.wmf = metadataList
@@ -95,7 +95,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.ico)
                 If _metadataExtractor.ico.Count > 0 Then
-                    _currentList = _metadataExtractor.ico
+                    _currentList = New ArrayList(_metadataExtractor.ico)
                     _metadataExtractor.ico.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.ico = metadataList
@@ -104,7 +104,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.wma)
                 If _metadataExtractor.wma.Count > 0 Then
-                    _currentList = _metadataExtractor.wma
+                    _currentList = New ArrayList(_metadataExtractor.wma)
                     _metadataExtractor.wma.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.wma = metadataList
@@ -113,7 +113,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.wmv)
                 If _metadataExtractor.wmv.Count > 0 Then
-                    _currentList = _metadataExtractor.wmv
+                    _currentList = New ArrayList(_metadataExtractor.wmv)
                     _metadataExtractor.wmv.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.wmv = metadataList
@@ -122,7 +122,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.mp3)
                 If _metadataExtractor.mp3.Count > 0 Then
-                    _currentList = _metadataExtractor.mp3
+                    _currentList = New ArrayList(_metadataExtractor.mp3)
                     _metadataExtractor.mp3.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.mp3 = metadataList
@@ -131,7 +131,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.pdf)
                 If _metadataExtractor.pdf.Count > 0 Then
-                    _currentList = _metadataExtractor.pdf
+                    _currentList = New ArrayList(_metadataExtractor.pdf)
                     _metadataExtractor.pdf.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.pdf = metadataList
@@ -140,7 +140,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.jpg)
                 If _metadataExtractor.jpg.Count > 0 Then
-                    _currentList = _metadataExtractor.jpg
+                    _currentList = New ArrayList(_metadataExtractor.jpg)
                     _metadataExtractor.jpg.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.jpg = metadataList
@@ -149,7 +149,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.tif)
                 If _metadataExtractor.tif.Count > 0 Then
-                    _currentList = _metadataExtractor.tif
+                    _currentList = New ArrayList(_metadataExtractor.tif)
                     _metadataExtractor.tif.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.tif = metadataList
@@ -158,7 +158,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.png)
                 If _metadataExtractor.png.Count > 0 Then
-                    _currentList = _metadataExtractor.png
+                    _currentList = New ArrayList(_metadataExtractor.png)
                     _metadataExtractor.png.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.png = metadataList
@@ -167,7 +167,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.gif)
                 If _metadataExtractor.gif.Count > 0 Then
-                    _currentList = _metadataExtractor.gif
+                    _currentList = New ArrayList(_metadataExtractor.gif)
                     _metadataExtractor.gif.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.gif = metadataList
@@ -176,7 +176,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.bmp)
                 If _metadataExtractor.bmp.Count > 0 Then
-                    _currentList = _metadataExtractor.bmp
+                    _currentList = New ArrayList(_metadataExtractor.bmp)
                     _metadataExtractor.bmp.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.bmp = metadataList
@@ -185,7 +185,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.eml)
                 If _metadataExtractor.eml.Count > 0 Then
-                    _currentList = _metadataExtractor.eml
+                    _currentList = New ArrayList(_metadataExtractor.eml)
                     _metadataExtractor.eml.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.eml = metadataList
@@ -194,7 +194,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.msg)
                 If _metadataExtractor.msg.Count > 0 Then
-                    _currentList = _metadataExtractor.msg
+                    _currentList = New ArrayList(_metadataExtractor.msg)
                     _metadataExtractor.msg.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.msg = metadataList
@@ -206,7 +206,7 @@ Partial Public Class MainForm
             Case AppStrings.GENERAL
             Case CStr(ExtractType.pps)
                 If _metadataExtractor.pps.Count > 0 Then
-                    _currentList = _metadataExtractor.pps
+                    _currentList = New ArrayList(_metadataExtractor.pps)
                     _metadataExtractor.pps.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.pps = metadataList
@@ -215,7 +215,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.oft)
                 If _metadataExtractor.oft.Count > 0 Then
-                    _currentList = _metadataExtractor.oft
+                    _currentList = New ArrayList(_metadataExtractor.oft)
                     _metadataExtractor.oft.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.oft = metadataList
@@ -224,7 +224,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.psd)
                 If _metadataExtractor.psd.Count > 0 Then
-                    _currentList = _metadataExtractor.psd
+                    _currentList = New ArrayList(_metadataExtractor.psd)
                     _metadataExtractor.psd.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.psd = metadataList
@@ -233,7 +233,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.ai)
                 If _metadataExtractor.ai.Count > 0 Then
-                    _currentList = _metadataExtractor.ai
+                    _currentList = New ArrayList(_metadataExtractor.ai)
                     _metadataExtractor.ai.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.ai = metadataList
@@ -242,7 +242,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.potx)
                 If _metadataExtractor.potx.Count > 0 Then
-                    _currentList = _metadataExtractor.potx
+                    _currentList = New ArrayList(_metadataExtractor.potx)
                     _metadataExtractor.potx.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.potx = metadataList
@@ -251,7 +251,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.dotx)
                 If _metadataExtractor.dotx.Count > 0 Then
-                    _currentList = _metadataExtractor.dotx
+                    _currentList = New ArrayList(_metadataExtractor.dotx)
                     _metadataExtractor.dotx.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.dotx = metadataList
@@ -260,7 +260,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.ppsx)
                 If _metadataExtractor.ppsx.Count > 0 Then
-                    _currentList = _metadataExtractor.ppsx
+                    _currentList = New ArrayList(_metadataExtractor.ppsx)
                     _metadataExtractor.ppsx.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.ppsx = metadataList
@@ -270,7 +270,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.xltx)
                 If _metadataExtractor.xltx.Count > 0 Then
-                    _currentList = _metadataExtractor.xltx
+                    _currentList = New ArrayList(_metadataExtractor.xltx)
                     _metadataExtractor.xltx.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.xltx = metadataList
@@ -279,7 +279,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.pot)
                 If _metadataExtractor.pot.Count > 0 Then
-                    _currentList = _metadataExtractor.pot
+                    _currentList = New ArrayList(_metadataExtractor.pot)
                     _metadataExtractor.pot.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.pot = metadataList
@@ -288,7 +288,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.dot)
                 If _metadataExtractor.dot.Count > 0 Then
-                    _currentList = _metadataExtractor.dot
+                    _currentList = New ArrayList(_metadataExtractor.dot)
                     _metadataExtractor.dot.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.dot = metadataList
@@ -297,7 +297,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.dotm)
                 If _metadataExtractor.dotm.Count > 0 Then
-                    _currentList = _metadataExtractor.dotm
+                    _currentList = New ArrayList(_metadataExtractor.dotm)
                     _metadataExtractor.dotm.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.dotm = metadataList
@@ -306,7 +306,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.docm)
                 If _metadataExtractor.docm.Count > 0 Then
-                    _currentList = _metadataExtractor.docm
+                    _currentList = New ArrayList(_metadataExtractor.docm)
                     _metadataExtractor.docm.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.docm = metadataList
@@ -314,7 +314,7 @@ Partial Public Class MainForm
                 _currentList.Clear()
             Case CStr(ExtractType.xlsm)
                 If _metadataExtractor.xlsm.Count > 0 Then
-                    _currentList = _metadataExtractor.xlsm
+                    _currentList = New ArrayList(_metadataExtractor.xlsm)
                     _metadataExtractor.xlsm.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
 
                 Else
@@ -324,7 +324,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.xlsb)
                 If _metadataExtractor.xlsb.Count > 0 Then
-                    _currentList = _metadataExtractor.xlsb
+                    _currentList = New ArrayList(_metadataExtractor.xlsb)
                     _metadataExtractor.xlsb.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.xlsb = metadataList
@@ -333,18 +333,18 @@ Partial Public Class MainForm
 
 
             Case CStr(ExtractType.xltm)
-                If _metadataExtractor.xlsb.Count > 0 Then
-                    _currentList = _metadataExtractor.xlsb
-                    _metadataExtractor.xlsb.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
+                If _metadataExtractor.xltm.Count > 0 Then
+                    _currentList = New ArrayList(_metadataExtractor.xltm)
+                    _metadataExtractor.xltm.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
-                    _metadataExtractor.xlsb = metadataList
+                    _metadataExtractor.xltm = metadataList
                 End If
                 _currentList.Clear()
 
 
             Case CStr(ExtractType.url)
                 If _metadataExtractor.url.Count > 0 Then
-                    _currentList = _metadataExtractor.url
+                    _currentList = New ArrayList(_metadataExtractor.url)
                     _metadataExtractor.url.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.url = metadataList
@@ -353,7 +353,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.mht)
                 If _metadataExtractor.mht.Count > 0 Then
-                    _currentList = _metadataExtractor.mht
+                    _currentList = New ArrayList(_metadataExtractor.mht)
                     _metadataExtractor.mht.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.mht = metadataList
@@ -362,7 +362,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.zip)
                 If _metadataExtractor.zip.Count > 0 Then
-                    _currentList = _metadataExtractor.zip
+                    _currentList = New ArrayList(_metadataExtractor.zip)
                     _metadataExtractor.zip.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.zip = metadataList
@@ -371,7 +371,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.xps)
                 If _metadataExtractor.xps.Count > 0 Then
-                    _currentList = _metadataExtractor.xps
+                    _currentList = New ArrayList(_metadataExtractor.xps)
                     _metadataExtractor.xps.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.xps = metadataList
@@ -380,7 +380,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.odg)
                 If _metadataExtractor.odg.Count > 0 Then
-                    _currentList = _metadataExtractor.odg
+                    _currentList = New ArrayList(_metadataExtractor.odg)
                     _metadataExtractor.odg.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.odg = metadataList
@@ -389,7 +389,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.odt)
                 If _metadataExtractor.odt.Count > 0 Then
-                    _currentList = _metadataExtractor.odt
+                    _currentList = New ArrayList(_metadataExtractor.odt)
                     _metadataExtractor.odt.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.odt = metadataList
@@ -398,7 +398,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.odp)
                 If _metadataExtractor.odp.Count > 0 Then
-                    _currentList = _metadataExtractor.odp
+                    _currentList = New ArrayList(_metadataExtractor.odp)
                     _metadataExtractor.odp.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.odp = metadataList
@@ -407,7 +407,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.ods)
                 If _metadataExtractor.ods.Count > 0 Then
-                    _currentList = _metadataExtractor.ods
+                    _currentList = New ArrayList(_metadataExtractor.ods)
                     _metadataExtractor.ods.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.ods = metadataList
@@ -416,7 +416,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.ott)
                 If _metadataExtractor.ott.Count > 0 Then
-                    _currentList = _metadataExtractor.ott
+                    _currentList = New ArrayList(_metadataExtractor.ott)
                     _metadataExtractor.ott.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.ott = metadataList
@@ -425,7 +425,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.vsd)
                 If _metadataExtractor.vsd.Count > 0 Then
-                    _currentList = _metadataExtractor.vsd
+                    _currentList = New ArrayList(_metadataExtractor.vsd)
                     _metadataExtractor.vsd.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.vsd = metadataList
@@ -434,7 +434,7 @@ Partial Public Class MainForm
 
             Case CStr(ExtractType.fennodex)
                 If _metadataExtractor.fennodex.Count > 0 Then
-                    _currentList = _metadataExtractor.fennodex
+                    _currentList = New ArrayList(_metadataExtractor.fennodex)
                     _metadataExtractor.fennodex.AddRange(Array.FindAll(metadataList.ToArray, AddressOf IsNotExcluded))
                 Else
                     _metadataExtractor.fennodex = metadataList
