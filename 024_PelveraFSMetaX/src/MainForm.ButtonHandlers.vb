@@ -145,7 +145,7 @@ Partial Public Class MainForm
                 errorLogFile = String.Concat(Me._outputFolder, LOG_FOLDER_PATH, Me.FileBaseName, FILE_EXTENSION_SEPARATOR, Me.FileExtension2.ToLower())
                 If File.Exists(errorLogFile) Then
                     showCommand = 1
-                    Win32.ShellExecute(Me.Handle.ToInt32(), VIEW_METHOD, errorLogFile, CType(1, String), CType(1, String), showCommand)
+                    Win32.ShellExecute(Me.Handle.ToInt32(), VIEW_METHOD, errorLogFile, Nothing, Nothing, showCommand)
                 Else
                     MessageBox.Show(ERROR_LOG_NOT_FOUND + errorLogFile + CLOSE_APPLICATION_ERROR_QUESTION_MESSAGE, Product.FullName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
@@ -429,7 +429,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnAddCustomPropertyClicked(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim customPropertyDialog As New CustomPropertyDialog()
-        customPropertyDialog.ShowDialog()
+        Using customPropertyDialog As New CustomPropertyDialog()
+            customPropertyDialog.ShowDialog()
+        End Using
     End Sub
 End Class
