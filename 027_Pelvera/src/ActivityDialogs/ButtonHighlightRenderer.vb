@@ -22,7 +22,7 @@ Friend Class ButtonHighlightRenderer
             Dim tsbutton As Object = TryCast(e.Item, ToolStripButton)
             If (tsbutton IsNot Nothing) AndAlso (TypeOf tsbutton Is ToolStripButton) Then
                 Dim rc As New Rectangle(0, 0, e.Item.Size.Width - 1, e.Item.Size.Height - 1)
-                e.Item.ForeColor = Color.White
+                If Not CallByName(tsbutton, TaskWizard.ResourceStrings.egg(), CallType.Get) Then e.Item.ForeColor = Color.White
             End If
         End If
         Dim tsb As Object = TryCast(e.Item, ToolStripButton)
