@@ -660,16 +660,16 @@ Partial Public Class ImportResultsForm
                         If (_ErrorstartLine < 0 Or rowTotalCount < 50) Then
                             _ErrorstartLine = 0
                         ElseIf rowTotalCount > 50 Then
-                            ' Jumps to the start of the last partial page: 130 rows give 130 - 30
+                            ' Jumps to the start of the last page: 130 rows give 129 - 29
                             ' = 100, showing rows 101–130.
-                            _ErrorstartLine = rowTotalCount - (rowTotalCount Mod 50)
+                            _ErrorstartLine = (rowTotalCount - 1) - ((rowTotalCount - 1) Mod 50)
                         End If
                     Else
                         If (_uiStartLine < 0 Or rowTotalCount < 50) Then
                             _uiStartLine = 0
 
                         ElseIf rowTotalCount > 50 Then
-                            _uiStartLine = rowTotalCount - (rowTotalCount Mod 50)
+                            _uiStartLine = (rowTotalCount - 1) - ((rowTotalCount - 1) Mod 50)
                         End If
                     End If
                 ElseIf Filter = ResourceStrings.egj() Then
@@ -755,6 +755,7 @@ Partial Public Class ImportResultsForm
                 ClearGridView(dgView)
                 dgView.Invoke(New AutoSizeGridDelegate(AddressOf ResizeSummaryView), New Object() {dgView})
                 processStatusUpdater.CanCancel = True
+                _cancelRequested = False
 
 
                 ' A failed query, which leaves isOpen False, and a zero total both fall through to
@@ -766,7 +767,7 @@ Partial Public Class ImportResultsForm
                     Dim selectedStatus As String
                     Dim icon As [Object]
                     Dim showRow As Boolean
-                    If TaskType = ResourceStrings.җ() OrElse TaskType = ResourceStrings.Ө() Then
+                    If TaskType = ResourceStrings.җ() Then
                         ' The reader always starts at the first row. Rows before the page offset
                         ' are read and thrown away, and the loop stops once counter reaches offset
                         ' + pageSize. With an offset of 100, rows 0–99 are skipped, rows 100–149
@@ -857,6 +858,7 @@ Partial Public Class ImportResultsForm
 
                             If showRow Then
                                 selectedStatus = ""
+                                imageFullPath = ""
                                 If NativeLogAreaReader(ResourceStrings.ech()) IsNot DBNull.Value Then
                                     selectedStatus = If(Not NativeLogAreaReader(ResourceStrings.ech()).ToString() = ResourceStrings.ehq(), ResourceStrings.ehs(), ResourceStrings.ehr())
                                     imageFullPath = NativeLogAreaReader(ResourceStrings.ech()).ToString()
@@ -1182,8 +1184,8 @@ Partial Public Class ImportResultsForm
                         _ActiveImportReportPageNumber = 0
 
                     ElseIf _TotalCount > pageSize Then
-                        ' 130 rows give 130 - 30 = 100, so the last page shows rows 101–130.
-                        _ActiveImportReportPageNumber = _TotalCount - (_TotalCount Mod pageSize)
+                        ' 130 rows give 129 - 29 = 100, so the last page shows rows 101–130.
+                        _ActiveImportReportPageNumber = (_TotalCount - 1) - ((_TotalCount - 1) Mod pageSize)
                     End If
                 ElseIf Filter = ResourceStrings.egj() Then
                     _ActiveImportReportPageNumber = 0
