@@ -18,7 +18,7 @@ Partial Public Class MigrationForm
         Try
             Dim fileName As String = filePath
             If FileUtilities.Exists(fileName) Then
-                Dim defaultDoc As XDocument = XDocument.Load(File.OpenRead(filePath))
+                Dim defaultDoc As XDocument = XDocument.Load(filePath)
                 Dim ws As XNamespace = defaultDoc.Root.Name.Namespace
                 If (Not IsNothing(defaultDoc.Elements(ws + ResourceStrings.dzc()))) Then
                     Dim Requirements = defaultDoc.Descendants(ws + ResourceStrings.dzd())
@@ -414,6 +414,7 @@ Partial Public Class MigrationForm
             processStatusUpdater.StartProcess(Me, ResourceStrings.dth(), Nothing)
 
         Catch exp As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.dre(), "OnReloadClick", exp.Message)
         Finally
             ' isMigrating is reset even when the reload fails.
             isMigrating = False
