@@ -43,6 +43,7 @@ Partial Public Class MigrationForm : Inherits Form : Implements App2.ISourceTree
             Dim currentOrder As Double = currentRow.Cells(ResourceStrings.OrdColumn()).Value
             currentRow.Cells(ResourceStrings.OrdColumn()).Value = nextRow.Cells(ResourceStrings.OrdColumn()).Value
             nextRow.Cells(ResourceStrings.OrdColumn()).Value = currentOrder
+            ItemsToImportGrid.Sort(ItemsToImportGrid.Columns(ResourceStrings.OrdColumn()), ComponentModel.ListSortDirection.Ascending)
             ' The row is fetched again by index after the swap, so the selection lands on whatever
             ' row now occupies the next position.
             nextRow = ItemsToImportGrid.Rows(nextIndex)
