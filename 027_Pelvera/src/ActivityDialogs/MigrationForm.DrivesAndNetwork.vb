@@ -118,9 +118,9 @@ Implements App2.IUIManager, MappingWizard.ILocalizable
                 BuildListColumns(4, targetListView, True, True)
             End If
 
-            ' Each drive has its own Try. A drive that is not ready makes TotalSize or
-            ' AvailableFreeSpace throw IOException, which is logged, and the remaining drives
-            ' still load.
+            ' Each drive has its own Try. A drive that is not ready shows fallback size text
+            ' instead of reading TotalSize or AvailableFreeSpace; other failures are logged, and
+            ' the remaining drives still load.
             For Each driveItem As System.IO.DriveInfo In drivesArray
                 Try
                     ' These cases cover all seven DriveType values, so itemImageName is set for
@@ -201,11 +201,11 @@ Implements App2.IUIManager, MappingWizard.ILocalizable
                             If Err.Number <> 0 Then
                                 .Add(ResourceStrings.dwn())
                             End If
-                            .Add(FileSystemUtilities.FileUtilities.FormatSize(driveItem.TotalSize))
+                            .Add(If(driveItem.IsReady, FileSystemUtilities.FileUtilities.FormatSize(driveItem.TotalSize), ResourceStrings.Δ()))
                             If Err.Number <> 0 Then
                                 .Add(ResourceStrings.Δ())
                             End If
-                            .Add(FileSystemUtilities.FileUtilities.FormatSize(driveItem.AvailableFreeSpace))
+                            .Add(If(driveItem.IsReady, FileSystemUtilities.FileUtilities.FormatSize(driveItem.AvailableFreeSpace), ResourceStrings.Δ()))
                             If Err.Number <> 0 Then
                                 .Add(ResourceStrings.Δ())
                             End If
@@ -305,8 +305,8 @@ Implements App2.IUIManager, MappingWizard.ILocalizable
                 End If
                 Return
 
-            ' This branch does not return, unlike every case above, so the path resolution after
-            ' End Select always runs for it and LoadDirectoryContents is called again at the end.
+            ' This branch returns only for fixed drives; for any other node the path resolution
+            ' after End Select runs and LoadDirectoryContents is called once at the end.
             Case Else
                 ' Sabit sürücü ise doğrudan yükle.
                 If IsFixedDrive(CType(importNode.Tag, String)) Then
@@ -319,6 +319,7 @@ Implements App2.IUIManager, MappingWizard.ILocalizable
                             SourceListView.Clear()
                         End If
                     End If
+                    Return
                 End If
         End Select
 
