@@ -430,8 +430,6 @@ NextFile:
 
         Try
 
-            pFolderInfos.Dispose()
-
             Dim rootfo As ImportModel.ItemListIndex = pFolderInfos.Children
 
             For Each p_ArchivefolderInfo As ImportModel.IImportSource In pFolderInfos.Children()
