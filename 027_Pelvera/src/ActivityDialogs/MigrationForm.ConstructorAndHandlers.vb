@@ -290,7 +290,7 @@ Partial Public Class MigrationForm
                             ' request stays Nothing and the item is treated as missing.
                             For Each selectedNode In DestinationTreeView.SelectedNode.Nodes
                                 If (CType(selectedNode, DestinationTreeNode).NodeType = DestinationNodeType.Shelf) Then
-                                    Dim itemsRequest1 As ImportResult = ShellCacheAccess.RequestManager.CreateFolderContentRequest(destPath, "", Nothing)
+                                    Dim itemsRequest1 As ImportResult = ShellCacheAccess.RequestManager.CreateFolderContentRequest(CType(selectedNode, DestinationTreeNode).Path(), "", Nothing)
 
                                     request = itemsRequest1.GetItemRequest(path)
                                     Exit For
@@ -327,7 +327,7 @@ Partial Public Class MigrationForm
                 Me.Invoke(New ResultCallback(Of DialogResult)(AddressOf ShowCompletionMessage))
             End If
         Catch ex As Exception
-
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ClassNameText(), "TryResolveImportPath", ex.Message)
         End Try
         Return subResult
     End Function
