@@ -319,8 +319,8 @@ Partial Public Class MigrationForm
                     End Try
                 Case strDataTypeSize
                     ' Unit suffixes are stripped first so that only the numeric part is parsed.
-                    x_val = x_val.Replace(FileSizeOfItems, "").Replace(FileSizeOfSubItems, "")
-                    y_val = y_val.Replace(FileSizeOfItems, "").Replace(FileSizeOfSubItems, "")
+                    x_val = If(x_val, "").Replace(FileSizeOfItems, "").Replace(FileSizeOfSubItems, "")
+                    y_val = If(y_val, "").Replace(FileSizeOfItems, "").Replace(FileSizeOfSubItems, "")
 
                     Dim intX As Double
                     Dim intY As Double
@@ -332,7 +332,7 @@ Partial Public Class MigrationForm
 
                         ' The difference is rounded to Integer, so sizes less than 0.5 apart
                         ' compare as equal.
-                        return_value = CInt(intX - intY)
+                        return_value = Math.Sign(Math.Round(intX - intY))
                     Else
 
                         return_value = 0
@@ -347,7 +347,7 @@ Partial Public Class MigrationForm
                     If (Double.TryParse(x_val, NumberStyles.Any, CultureInfo.CurrentCulture, dableX) And
                         Double.TryParse(y_val, NumberStyles.Any, CultureInfo.CurrentCulture, dableY)) Then
 
-                        return_value = CType(dableX - dableY, Integer)
+                        return_value = Math.Sign(Math.Round(dableX - dableY))
                     Else
 
                         ' If either value is not numeric, both are compared as text.
