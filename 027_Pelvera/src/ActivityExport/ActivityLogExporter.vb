@@ -118,8 +118,8 @@ Namespace ActivityExport
                                     ItemCount2 = xe.Attribute(UiText.ItemCount2Attribute()).Value
                                     ItemSize = xe.Attribute(UiText.ItemSizeAttribute()).Value
                                     strSize = FormatSize(ItemSize)
-                                    WithCWa = IIf(String.IsNullOrEmpty(xe.Attribute(UiText.CreatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.CreatedItemsAttribute()).Value))
-                                    WithCWb = IIf(String.IsNullOrEmpty(xe.Attribute(UiText.UpdatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.UpdatedItemsAttribute()).Value))
+                                    WithCWa = If(String.IsNullOrEmpty(xe.Attribute(UiText.CreatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.CreatedItemsAttribute()).Value))
+                                    WithCWb = If(String.IsNullOrEmpty(xe.Attribute(UiText.UpdatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.UpdatedItemsAttribute()).Value))
                                     SourceItemsCount1 = xe.Attribute(UiText.SourceCount1Attribute()).Value
                                     DestinationItemsCount1 = xe.Attribute(UiText.DestinationCount1Attribute()).Value
                                     DestinationItemSize = xe.Attribute(UiText.DestinationSizeAttribute()).Value
@@ -235,8 +235,8 @@ Namespace ActivityExport
                                     WithCN = xe.Attribute(UiText.WithCNAttribute()).Value
                                     WithCA = xe.Attribute(UiText.WithCAAttribute()).Value
                                     strSize = FormatSize(ItemSize)
-                                    WithCWa = IIf(String.IsNullOrEmpty(xe.Attribute(UiText.CreatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.CreatedItemsAttribute()).Value))
-                                    WithCWb = IIf(String.IsNullOrEmpty(xe.Attribute(UiText.UpdatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.UpdatedItemsAttribute()).Value))
+                                    WithCWa = If(String.IsNullOrEmpty(xe.Attribute(UiText.CreatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.CreatedItemsAttribute()).Value))
+                                    WithCWb = If(String.IsNullOrEmpty(xe.Attribute(UiText.UpdatedItemsAttribute()).Value), 0, Convert.ToInt32(xe.Attribute(UiText.UpdatedItemsAttribute()).Value))
                                     SourceItemsCount1 = xe.Attribute(UiText.SourceCount1Attribute()).Value
                                     DestinationItemsCount1 = xe.Attribute(UiText.DestinationCount1Attribute()).Value
                                     DestinationItemSize = xe.Attribute(UiText.DestinationSizeAttribute()).Value
