@@ -153,6 +153,7 @@ Friend Class ActivityLogItem
         ' ShowDialog is modal and blocks the caller until the viewer closes.
         Dim dlg As New SharePointConnection.ActivityLogDialog(controller, viewer)
         dlg.ShowDialog()
+        dlg.Dispose()
         dlg = Nothing
     End Sub
 
