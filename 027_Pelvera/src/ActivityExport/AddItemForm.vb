@@ -32,7 +32,7 @@ Public Class AddItemForm
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Me.m_column.Clear()
         For Each s As String In Me.txtdestination.Lines
-            If Not String.IsNullOrEmpty(s) Then
+            If Not String.IsNullOrEmpty(s.Trim()) Then
                 Me.m_column.Add(s.Trim())
             End If
         Next
