@@ -47,7 +47,7 @@ Public Class ColumnMappingForm2
 		mappingHost = _ShowMetadaDialogUI
 
 		' Destinations the user may not map directly, checked in setBtn_Click.
-		reservedColumns.AddRange(New String() {SharePointDefaultText, Modified, Created, SpecificValueText, CustomPropertyText, UseFunctionText, ModifiedBy, FileSize, UseAsInDestinationText})
+		reservedColumns.AddRange(New String() {SharePointDefaultText, SpecificValueText, CustomPropertyText, UseFunctionText, UseAsInDestinationText})
 
 	End Sub
 
@@ -129,7 +129,7 @@ Public Class ColumnMappingForm2
 							CboSource.Visible = False
 							txtSource.Visible = False
 
-							SpecifyDateTimePicker.CustomFormat = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern + System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+							SpecifyDateTimePicker.CustomFormat = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern + " " + System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
 
 						Else
 							BindSpecificValueCtrl()
@@ -195,6 +195,7 @@ Public Class ColumnMappingForm2
 					' be set.
 					pnlDefault.Enabled = Not String.Equals(Source_type, "Default", StringComparison.InvariantCultureIgnoreCase)
 					SpecifyDateTimePicker.Visible = False
+					ShowMacroBuilderButton.Visible = False
 					FunctionButton.Visible = String.Equals(Source_type, UseFunction, StringComparison.InvariantCultureIgnoreCase)
 				End If
 				' The date picker takes priority over CboSource, since both fill the same docked
@@ -295,7 +296,7 @@ Public Class ColumnMappingForm2
 
 	Private Sub BindSpecificValueCtrl()
 		Try
-			txtSource.Text = "Type specific value here"
+			txtSource.Text = "{Type specific value here}"
 			txtSource.ForeColor = Color.Gray
 
 
@@ -307,7 +308,7 @@ Public Class ColumnMappingForm2
 
 	Private Sub BindSpecialFolderCtrl()
 		Try
-			txtSource.Text = "Type Special Folder here"
+			txtSource.Text = "{Type Special Folder here}"
 			txtSource.ForeColor = Color.Gray
 
 
