@@ -14,9 +14,10 @@ Partial Public Class CredentialForm
         Try
             ' The dialog is shown modally with this form as owner, so the form stays blocked until
             ' it closes.
-            Dim addmap As New MetadataFolderForm(Me, currentItemKey)
-            addmap.Model = settings
-            addmap.ShowDialog(Me)
+            Using addmap As New MetadataFolderForm(Me, currentItemKey)
+                addmap.Model = settings
+                addmap.ShowDialog(Me)
+            End Using
         Catch ex As Exception
             LogManager.GetInstance().WriteToLog(Strings2.MapUI, Strings2.AddMenu, ex.Message)
         End Try
@@ -60,7 +61,7 @@ Partial Public Class CredentialForm
     End Sub
 
     Private Sub OnAddItemsClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim namesDialog As New ExcludedNamesDialog()
+        Using namesDialog As New ExcludedNamesDialog()
         Dim newItem As ListViewItem
         If namesDialog.ShowDialog(Me) = DialogResult.OK Then
             For Each itemName As String In namesDialog.SelectedNames
@@ -92,6 +93,7 @@ Partial Public Class CredentialForm
             ' skipped.
             isDirty = True
         End If
+        End Using
     End Sub
 
     Private Sub OnListKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
@@ -139,7 +141,7 @@ Partial Public Class CredentialForm
             If Not String.Equals(currentItemKey, Strings2.None, StringComparison.InvariantCultureIgnoreCase) Then
                 ' This throws when no row is selected; the catch below logs it.
                 Dim lstItem As ListViewItem = MetadataListView.SelectedItems(0)
-                Dim editmap As New MetadataFileForm(Me, currentItemKey)
+                Using editmap As New MetadataFileForm(Me, currentItemKey)
                 editmap.MirrorProfile = settings
                 selectedIndex = 0
                 ' The row count and selected index are captured before the dialog opens, so they
@@ -150,6 +152,7 @@ Partial Public Class CredentialForm
                 ' the edit state.
                 ChangeUIContentForEditMode()
                 editmap.ShowDialog(Me)
+                End Using
             Else
                 ' The hint is placed relative to the tree view and disappears after 2000 ms.
                 hintPopup.Show(Strings2.PleaseSelectAnMapInConsoleMode, Me, Me.GroupTreeView.Location.X + 55, Me.GroupTreeView.Location.Y + 85, 2000)
