@@ -40,6 +40,7 @@ Namespace ActivityExport
             ' prompt filter, so duplicates and the prompt entry count toward showing the list.
             TargetListView.Visible = dialog.SiteFolderNames.Count > 0 Or dialog.SiteFileNames.Count > 0
             TargetHintLabel.Visible = Not TargetListView.Visible
+            dialog.Dispose()
         End Sub
 
         Private Sub ShowFilterGroupsDialog()
@@ -88,6 +89,7 @@ Namespace ActivityExport
             End If
             TargetListView.Visible = dialog.ExtraUsers.Count > 0 Or dialog.ExtraGroups.Count > 0
             TargetHintLabel.Visible = Not TargetListView.Visible
+            dialog.Dispose()
         End Sub
 
         ''' <summary>
