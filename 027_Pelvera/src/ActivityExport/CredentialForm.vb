@@ -88,10 +88,11 @@ Partial Public Class CredentialForm
                 Try
                     ' If enumerating the directory fails, the error is logged and domainNames
                     ' keeps any names added before the failure.
-                    Dim domains As New DirectoryEntry()
+                    Using domains As New DirectoryEntry()
                     domains.Path = App.Wizard.Strings2.DirectoryRootPath
 
                     For Each domain As DirectoryEntry In domains.Children
+                      Using domain
                         ' The schema-class test is case-sensitive, and only children of that class
                         ' are collected. Progress is reported once per domain found, each time at
                         ' 100.
@@ -100,7 +101,9 @@ Partial Public Class CredentialForm
                             ProgressTracker.ReportProgress(App.Wizard.Strings2.DomainFoundMessage, 100)
 
                         End If
+                      End Using
                     Next
+                    End Using
                 Catch exe As ApplicationException
                     LoggerProvider.LogManager.GetLogger().WriteToLog(App.Wizard.Strings2.DomainLogSource, App.Wizard.Strings2.DomainErrorContext, exe.Message)
                 Catch ex As Exception
