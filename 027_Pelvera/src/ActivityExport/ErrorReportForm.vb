@@ -32,7 +32,7 @@ Public Class ErrorReportForm
             m_ErrorDatas.Columns.Add(New DataColumn("Remarks", GetType(String)))
             m_ErrorDatas.Columns.Add(New DataColumn("Stage", GetType(String), "", MappingType.Hidden))
 
-            m_ErrorDatas.PrimaryKey = New DataColumn() {m_ErrorDatas.Columns("SourceTask")}
+            m_ErrorDatas.PrimaryKey = New DataColumn() {m_ErrorDatas.Columns("SourceIdentifier")}
         End If
     End Sub
     ''' <summary>
@@ -44,18 +44,18 @@ Public Class ErrorReportForm
         Dim RemarksRow As DataRow = m_ErrorDatas.Rows.Find(p_SourceIdentifier)
         If (RemarksRow Is Nothing) Then
             RemarksRow = m_ErrorDatas.NewRow
-            RemarksRow.Item(0) = p_SourceIdentifier
-            RemarksRow.Item(1) = p_SourceTitle
-            RemarksRow.Item(2) = p_DestinationIdentifier
-            RemarksRow.Item(3) = p_DestinationTitle
+            RemarksRow.Item(0) = p_SourceTitle
+            RemarksRow.Item(1) = p_SourceIdentifier
+            RemarksRow.Item(2) = p_DestinationTitle
+            RemarksRow.Item(3) = p_DestinationIdentifier
             RemarksRow.Item(4) = p_Remarks
             RemarksRow.Item(5) = p_Stage
             m_ErrorDatas.Rows.Add(RemarksRow)
         Else
-            RemarksRow.Item(0) = p_SourceIdentifier
-            RemarksRow.Item(1) = p_SourceTitle
-            RemarksRow.Item(2) = p_DestinationIdentifier
-            RemarksRow.Item(3) = p_DestinationTitle
+            RemarksRow.Item(0) = p_SourceTitle
+            RemarksRow.Item(1) = p_SourceIdentifier
+            RemarksRow.Item(2) = p_DestinationTitle
+            RemarksRow.Item(3) = p_DestinationIdentifier
             RemarksRow.Item(4) = p_Remarks
             RemarksRow.Item(5) = p_Stage
 
