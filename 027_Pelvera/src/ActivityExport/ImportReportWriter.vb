@@ -645,6 +645,8 @@ Namespace ActivityExport
 
                     ' The file grid repeats the folder grid's layout and adds SameAsFolder cases,
                     ' which show the inherit-from-folder text.
+                    CloseSubDetails()
+                    CloseSubHead()
                     CreateSubHead()
                     AppendSubTitle(UiText.FilePropertiesTitle())
                     CreateGridDetails()
@@ -774,6 +776,8 @@ Namespace ActivityExport
 
                     ' The column grid appears only when the mapping has at least one column.
                     If settings.ColumnMapping.Columns.Count > 0 Then
+                        CloseSubDetails()
+                        CloseSubHead()
                         CreateSubHead()
                         AppendSubTitle(UiText.ColumnsTitle())
                         CreateGridDetails()
@@ -1458,6 +1462,7 @@ Namespace ActivityExport
             Dim fileAccess As AccessSet
             Dim fileNames As StringBuilder
             Dim folderNames As StringBuilder
+            Dim sectionOpened As Boolean = False
             Try
                 ' If either access set is enabled, each set is considered for its own section; if
                 ' neither is, a single disabled section is written.
@@ -1471,6 +1476,7 @@ Namespace ActivityExport
                             CreateSubHead()
                             AppendSubTitle(UiText.AccessSettingsTitle())
                             CreateSubDetails()
+                            sectionOpened = True
                             If fileAccess.IsEnabled() Then
                                 AppendSubPoint(UiText.StatusLabel(), UiText.EnabledText())
                                 fileNames = New StringBuilder()
@@ -1491,9 +1497,14 @@ Namespace ActivityExport
                     If source.AccessRecords() IsNot Nothing Then
                         folderAccess = source.AccessRecords()
                         If folderAccess.Entries().Names().Count > 0 Then
+                            If sectionOpened Then
+                                CloseSubDetails()
+                                CloseSubHead()
+                            End If
                             CreateSubHead()
                             AppendSubTitle(UiText.AccessRecordsTitle())
                             CreateSubDetails()
+                            sectionOpened = True
                             If folderAccess.IsEnabled() Then
                                 AppendSubPoint(UiText.StatusLabel(), UiText.EnabledText())
                                 folderNames = New StringBuilder()
@@ -1513,17 +1524,21 @@ Namespace ActivityExport
                     CreateSubHead()
                     AppendSubTitle(UiText.AccessDisabledTitle())
                     CreateSubDetails()
+                    sectionOpened = True
                     AppendSubPoint(UiText.StatusLabel(), UiText.DisabledText())
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.LogSourceSection(), UiText.LogAccessSettings(), ex.Message)
             Finally
-                CloseSubDetails()
-                CloseSubHead()
+                If sectionOpened Then
+                    CloseSubDetails()
+                    CloseSubHead()
+                End If
             End Try
         End Sub
 
         Private Sub AppendMoveSettings(ByVal source As ContentSource)
+            Dim sectionOpened As Boolean = False
             Try
                 ' `AndAlso` means MoveSettings() is not read for list tasks. The section appears
                 ' only for a move option other than DoNotMove.
@@ -1531,6 +1546,7 @@ Namespace ActivityExport
                     CreateSubHead()
                     AppendSubTitle(UiText.MoveSettingsTitle())
                     CreateSubDetails()
+                    sectionOpened = True
                     ' A move option other than these three writes no option row but still shows
                     ' the destination and the two flags.
                     If source.MoveSettings().MoveOption() = FileMoveConstants.MoveOptions.Archive Then
@@ -1555,8 +1571,10 @@ Namespace ActivityExport
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.LogSourceSection(), UiText.LogMoveSettings(), ex.Message)
             Finally
-                CloseSubDetails()
-                CloseSubHead()
+                If sectionOpened Then
+                    CloseSubDetails()
+                    CloseSubHead()
+                End If
             End Try
         End Sub
 
