@@ -77,7 +77,7 @@ Partial Public Class LibraryBrowserForm
                 processStatusUpdater.StartProcess(Me, UiText.SiteCollectionProcess, Nothing)
                 Me.Refresh()
                 If errorMessage = String.Empty Then
-                    URLTextBox.Text = coreRemoteSite.GetWebSiteURL()
+                    If coreRemoteSite IsNot Nothing Then URLTextBox.Text = coreRemoteSite.GetWebSiteURL()
                 Else
                     LibraryList.Items.Clear()
                     LibraryColumnsView.Items.Clear()
@@ -89,6 +89,10 @@ Partial Public Class LibraryBrowserForm
         Catch exp As Exception
 
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.LibraryBrowserFormLogName, UiText.LoadWebSiteCollectionLogName, exp.Message)
+            Cursor.Current = Cursors.Default
+            LibraryList.Items.Clear()
+            LibraryColumnsView.Items.Clear()
+            MessageBox.Show(exp.Message, Me.Text)
             Return False
         End Try
 
@@ -112,9 +116,9 @@ Partial Public Class LibraryBrowserForm
                     End If
                     Dim connectionMessage As String = ""
                     coreRemoteSite = siteConnection.OpenSite(urlToConnect, connectionMessage, Nothing)
-                    remoteObjectCollection = coreRemoteSite.GetObjectsFromSite(urlToConnect, remoteObjectType)
 
                     If Not (coreRemoteSite Is Nothing) Then
+                        remoteObjectCollection = coreRemoteSite.GetObjectsFromSite(urlToConnect, remoteObjectType)
                         LibraryList.Enabled = True
                         LoadWebSiteLibraryCollection()
                     Else
@@ -131,9 +135,12 @@ Partial Public Class LibraryBrowserForm
         Catch exp As System.Runtime.Remoting.RemotingException
             If exp.InnerException Is Nothing Then
                 errorMessage = exp.Message
+            Else
+                errorMessage = exp.InnerException.Message
             End If
         Catch exp As ApplicationException
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.LibraryBrowserFormLogName, UiText.ProcessStartLogName, exp.Message)
+            errorMessage = exp.Message
         Catch exp As Exception
             errorMessage = exp.Message
         Finally
@@ -169,10 +176,11 @@ Partial Public Class LibraryBrowserForm
                         End If
                     Next
                 End If
-                LibraryList.EndUpdate()
             End If
         Catch exp As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.LibraryBrowserFormLogName, UiText.LoadLibraryProcess, exp.Message)
+        Finally
+            LibraryList.EndUpdate()
         End Try
 
     End Sub
