@@ -117,14 +117,14 @@ Partial Public Class MappingForm
                 CbosourceType.SelectedIndex = CbosourceType.FindStringExact(CType(mappingHost, AppEnvironmentHost.IFormComponents).SourceType)
             Else
                 ' Set some default value for the SourceType
-                CbosourceType.SelectedIndex = 1
-                CbosourceType.SelectedIndex = 0
+                If CbosourceType.Items.Count > 1 Then CbosourceType.SelectedIndex = 1
+                If CbosourceType.Items.Count > 0 Then CbosourceType.SelectedIndex = 0
             End If
             ' The fallback panel is disabled for the approval status and formatted content columns
-            ' and for a Specific Value source. Otherwise an alternate value equal to the
+            ' and for a Specific Value or SharePoint Default source. Otherwise an alternate value equal to the
             ' SharePoint Default marker checks that option. Any other value, including an empty
             ' one, goes to "use value" with its text.
-            If Not String.Equals(CType(mappingHost, AppEnvironmentHost.IFormComponents).Destination, UiText.DestinationApprovalStatus, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(CType(mappingHost, AppEnvironmentHost.IFormComponents).Destination, UiText.DestinationFormattedContent, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(CType(mappingHost, AppEnvironmentHost.IFormComponents).SourceType, UiText.SourceTypeSpecificValue, StringComparison.InvariantCultureIgnoreCase) Then
+            If Not String.Equals(CType(mappingHost, AppEnvironmentHost.IFormComponents).Destination, UiText.DestinationApprovalStatus, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(CType(mappingHost, AppEnvironmentHost.IFormComponents).Destination, UiText.DestinationFormattedContent, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(Convert.ToString(CbosourceType.SelectedItem), UiText.SourceTypeSpecificValue, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(Convert.ToString(CbosourceType.SelectedItem), UiText.SourceTypeSharePointDefault, StringComparison.InvariantCultureIgnoreCase) Then
                 pnlDefault.Enabled = True
                 If String.Equals(alternateValue, UiText.SourceTypeSharePointDefault, StringComparison.InvariantCultureIgnoreCase) Then
                     optuseSharepointDefault.Checked = True
@@ -150,11 +150,12 @@ Partial Public Class MappingForm
     Private Sub FunctionButton_Click(sender As Object, e As EventArgs) Handles FunctionButton.Click
         Try
             If Not String.IsNullOrEmpty(txtDestination.Text) Then
-                Dim frmfunctionBilder As FormulaDialog = New FormulaDialog(txtSource.Text, txtDestination.Text)
-                If frmfunctionBilder.ShowDialog(Me) = DialogResult.OK Then
-                    ' All leading equals signs are dropped, so "=LEN(x)" is stored as "LEN(x)".
-                    txtSource.Text = frmfunctionBilder.Formula.TrimStart("="c)
-                End If
+                Using frmfunctionBilder As FormulaDialog = New FormulaDialog(txtSource.Text, txtDestination.Text)
+                    If frmfunctionBilder.ShowDialog(Me) = DialogResult.OK Then
+                        ' All leading equals signs are dropped, so "=LEN(x)" is stored as "LEN(x)".
+                        txtSource.Text = frmfunctionBilder.Formula.TrimStart("="c)
+                    End If
+                End Using
             Else
                 MessageBox.Show(UiText.DestinationMissingMessage, UiText.FunctionBuilderCaption)
             End If
@@ -224,7 +225,7 @@ Partial Public Class MappingForm
                     ElseIf String.Equals(destionationMapping, UiText.DestinationDateTime, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(destionationMapping, UiText.DestinationDate, StringComparison.InvariantCultureIgnoreCase) Then
                         CboSource.Visible = False
                         txtSource.Visible = False
-                        SpecifyDateTimePicker.CustomFormat = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern + CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+                        SpecifyDateTimePicker.CustomFormat = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern + " " + CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
                         If String.Equals(sourceType, UiText.SourceTypeSpecificValue, StringComparison.InvariantCultureIgnoreCase) Then
                             ' sourceValue was written by DateTime.ToString in
                             ' SetValueButton_Click, and CDate parses it with the same current
@@ -336,9 +337,9 @@ Partial Public Class MappingForm
             metadatafavorite.Visible = CboMetadataSource.Visible
             ShowMacroBuilderButton.Visible = txtSource.Visible And Not FunctionButton.Visible And (String.Equals(destionationMapping, UiText.DestinationNotes, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(destionationMapping, UiText.DestinationFileApproval, StringComparison.InvariantCultureIgnoreCase))
 
-            If String.Equals(destionationMapping, UiText.DestinationDateTime, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(txtDestination.Text, UiText.DestinationDate, StringComparison.InvariantCultureIgnoreCase) Then
+            If String.Equals(destionationMapping, UiText.DestinationDateTime, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(destionationMapping, UiText.DestinationDate, StringComparison.InvariantCultureIgnoreCase) Then
                 optuseSharepointDefault.Text = String.Format(UiText.DefaultValueFormat, UiText.DefaultValuePrefix, UiText.DateDefaultText)
-            ElseIf String.Equals(destionationMapping, UiText.DestinationSingleLine, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(txtDestination.Text, UiText.DestinationMultiLine, StringComparison.InvariantCultureIgnoreCase) Then
+            ElseIf String.Equals(destionationMapping, UiText.DestinationSingleLine, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(destionationMapping, UiText.DestinationMultiLine, StringComparison.InvariantCultureIgnoreCase) Then
                 optuseSharepointDefault.Text = String.Format(UiText.DefaultValueFormat, UiText.DefaultValuePrefix, UiText.TextDefaultText)
             ElseIf String.Equals(destionationMapping, UiText.DestinationNumber, StringComparison.InvariantCultureIgnoreCase) Then
                 optuseSharepointDefault.Text = String.Format(UiText.DefaultValueFormat, UiText.DefaultValuePrefix, UiText.NumberDefaultText)
