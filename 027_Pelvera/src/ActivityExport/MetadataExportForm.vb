@@ -50,12 +50,12 @@ Public Class MetadataExportForm
                     processStatusUpdater.MarqueeStyle = True
 
                     For Each item As System.Windows.Forms.ListViewItem In lbcolumns.CheckedItems
-                        ' Dictionary.Add throws on a duplicate trimmed name, and the empty Catch
-                        ' then ends the loop, so later checked columns are not added. Duplicates
-                        ' can come from two columns differing only in outer spaces, or from a
-                        ' second OK click, since _columnsList is never cleared. Every key gets the
-                        ' same value; only the keys carry the selection.
-                        _columnsList.Add(item.Text.Trim(), My.Resources.r1SA_Form1_124Label2Text)
+                        ' The indexer overwrites an entry with the same trimmed name instead of
+                        ' throwing, so later checked columns are still added. Duplicates can come
+                        ' from two columns differing only in outer spaces, or from a second OK
+                        ' click, since _columnsList is never cleared. Every key gets the same
+                        ' value; only the keys carry the selection.
+                        _columnsList(item.Text.Trim()) = My.Resources.r1SA_Form1_124Label2Text
                     Next
 
                 Catch ex As Exception
@@ -245,6 +245,7 @@ Public Class MetadataExportForm
         browser.RecordCount = _recordCount
 
         browser.ShowDialog()
+        browser.Dispose()
         browser = Nothing
 
         Me.FindForm().Refresh()
