@@ -308,7 +308,7 @@ Friend Class FileVersionStatusView
     ''' <summary>
     ''' Opens a new browser window to show the content of the link.
     ''' </summary>
-    Private Sub LinkLabel_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles WarningLinkMoreInfoLabel.LinkClicked
+    Private Sub LinkLabel_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
         System.Diagnostics.Process.Start("file:///" & System.Windows.Forms.Application.StartupPath & "\Help\Help.html")
     End Sub
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles WarningLinkMoreInfoLabel.LinkClicked
