@@ -155,7 +155,7 @@ Public Class CredentialControl
         txtPassword.Text = ""
     End Sub
 
-    Private Sub txtPassword_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtPassword_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPassword.TextChanged
         txtPassword.Tag = ""
         _credentialChanged = True
     End Sub
