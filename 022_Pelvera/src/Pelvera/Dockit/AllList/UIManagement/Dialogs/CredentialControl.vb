@@ -70,10 +70,10 @@ Public Class CredentialControl
                 ElseIf (TaskManagerBase.GetUserAndDomainName(ProfileListCombo.Text, UserName, Domain)) Then
                     Return New System.Net.NetworkCredential(UserName, Password, Domain)
                 Else
-                    ' An account that cannot be parsed is logged and falls back to
-                    ' DefaultCredentials rather than throwing.
+                    ' An account that cannot be parsed is logged and passed on as entered, with no
+                    ' domain, together with the entered password.
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(InternalConstants.InternalCategoryName_CredentialControl, InternalConstants.InternalEvent_CredentialControl_1.ToString(), InternalConstants.InternalEventMessage_CredentialControl_1)
-                    Return System.Net.CredentialCache.DefaultCredentials
+                    Return New System.Net.NetworkCredential(ProfileListCombo.Text, Password)
                 End If
             End If
         End Get
