@@ -98,13 +98,13 @@ Partial Public Class CredentialPromptControl
                 Return AppUtilities.CredentialProfiles.GetCredential(ProfileListCombo.Text)
             End If
 
-            ' Anything else is split into user and domain; if that split fails, it logs and falls
-            ' back to the process's default credentials.
+            ' Anything else is split into user and domain; if that split fails, it logs and passes
+            ' the name on as entered, with no domain, together with the entered password.
             If AppUtilities.CredentialParser.GetUserNameToCache(ProfileListCombo.Text, un, domain) Then
                 Return New System.Net.NetworkCredential(un, pwd, domain)
             Else
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(FormulaStrings.CredentialLogSource(), FormulaStrings.CredentialLogMethod(), FormulaStrings.CredentialLogMessage())
-                Return System.Net.CredentialCache.DefaultCredentials
+                Return New System.Net.NetworkCredential(ProfileListCombo.Text, pwd)
             End If
         End Get
     End Property
