@@ -324,12 +324,11 @@ Partial Public Class ColumnMappingPage
                                 Dim fol As New System.IO.FileInfo(FolderName)
                                 If String.Equals(fol.Name, BasicTemplate, StringComparison.InvariantCultureIgnoreCase) Then
                                     ' The basic template goes to index 1, straight after the
-                                    ' new-template entry. Removing the extension means a folder
-                                    ' "Sales.v2" is listed as "Sales".
-                                    columnMappingCombo.Items.Insert(1, System.IO.Path.GetFileNameWithoutExtension(fol.Name))
+                                    ' new-template entry.
+                                    columnMappingCombo.Items.Insert(1, fol.Name)
                                 Else
                                     'Adding all other templates apart from basic template to the drop down
-                                    columnMappingCombo.Items.Add(System.IO.Path.GetFileNameWithoutExtension(fol.Name))
+                                    columnMappingCombo.Items.Add(fol.Name)
                                 End If
                             Next
                         End If
