@@ -995,6 +995,7 @@ Public Class MappingLoadOption
                     + vertScrBarWidth
                 If width < newWidth Then width = newWidth
             Next
+            g.Dispose()
             s.DropDownWidth = width
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, "cboDateFormat_DropDown", ex.Message)
