@@ -615,7 +615,7 @@ Public Class MetadataLookupView
                 End If
                 ' The folder and file name are joined by plain concatenation, so the sample folder
                 ' path has to end with a separator.
-                sampleFileStream = New FileStream(CredentialHelpers.AppPaths.SampleFolder & ResourceStrings.CsvSampleFileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                sampleFileStream = New FileStream(CredentialHelpers.AppPaths.SampleFolder & ResourceStrings.CsvSampleFileName, FileMode.Create, FileAccess.ReadWrite)
                 reader = New StreamReader(resourceStream)
                 content = reader.ReadToEnd()
                 writer = New StreamWriter(sampleFileStream)
@@ -658,7 +658,7 @@ Public Class MetadataLookupView
                 If Not Directory.Exists(CredentialHelpers.AppPaths.SampleFolder) Then
                     Directory.CreateDirectory(CredentialHelpers.AppPaths.SampleFolder)
                 End If
-                sampleFileStream = New FileStream(CredentialHelpers.AppPaths.SampleFolder & ResourceStrings.ExcelSampleFileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                sampleFileStream = New FileStream(CredentialHelpers.AppPaths.SampleFolder & ResourceStrings.ExcelSampleFileName, FileMode.Create, FileAccess.ReadWrite)
                 writer = New BinaryWriter(sampleFileStream)
                 If writer IsNot Nothing Then
                     ' A VB array bound is the upper index, so this buffer holds 4097 bytes.
