@@ -674,9 +674,9 @@ Friend Class ImportSourcePage
                 End If
                 If selectedSource = Strings2.CrawlerDataSource() Then
                     ' Paths are joined with &, so the file name strings must begin with a
-                    ' directory separator. OpenOrCreate does not truncate an existing file; new
-                    ' content overwrites it from the start.
-                    fileStream = New FileStream(folderPath & Strings2.CrawlerSampleTextFile(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    ' directory separator. Create truncates an existing file, so it holds
+                    ' only the new content.
+                    fileStream = New FileStream(folderPath & Strings2.CrawlerSampleTextFile(), FileMode.Create, FileAccess.ReadWrite)
                     reader = New StreamReader(resourceStream)
                     content = reader.ReadToEnd()
                     writer = New StreamWriter(fileStream)
@@ -685,7 +685,7 @@ Friend Class ImportSourcePage
                     If Not writer Is Nothing Then writer.Flush()
                     System.Diagnostics.Process.Start(folderPath & Strings2.CrawlerSampleTextFile())
                 ElseIf selectedSource = Strings2.ExcelSource() Then
-                    fileStream = New FileStream(folderPath & Strings2.ExcelSampleTextFile(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    fileStream = New FileStream(folderPath & Strings2.ExcelSampleTextFile(), FileMode.Create, FileAccess.ReadWrite)
                     reader = New StreamReader(resourceStream)
                     content = reader.ReadToEnd()
                     writer = New StreamWriter(fileStream)
@@ -731,7 +731,7 @@ Friend Class ImportSourcePage
                     Directory.CreateDirectory(folderPath)
                 End If
                 If selectedSource = Strings2.CrawlerDataSource() Then
-                    fileStream = New FileStream(folderPath & Strings2.CrawlerSampleWorkbookFile(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    fileStream = New FileStream(folderPath & Strings2.CrawlerSampleWorkbookFile(), FileMode.Create, FileAccess.ReadWrite)
                     writer = New BinaryWriter(fileStream)
                     If writer IsNot Nothing Then
                         ' VB array bounds are inclusive, so this buffer holds 4097 bytes. The loop
@@ -748,7 +748,7 @@ Friend Class ImportSourcePage
                     If Not writer Is Nothing Then writer.Flush()
                     System.Diagnostics.Process.Start(folderPath & Strings2.CrawlerSampleWorkbookFile())
                 ElseIf selectedSource = Strings2.ExcelSource() Then
-                    fileStream = New FileStream(folderPath & Strings2.ExcelSampleWorkbookFile(), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    fileStream = New FileStream(folderPath & Strings2.ExcelSampleWorkbookFile(), FileMode.Create, FileAccess.ReadWrite)
                     writer = New BinaryWriter(fileStream)
                     If writer IsNot Nothing Then
                         Dim buffer As Byte() = New Byte(4096) {}
