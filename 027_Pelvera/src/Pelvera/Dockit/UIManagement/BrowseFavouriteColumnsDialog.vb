@@ -257,7 +257,7 @@ Public Class BrowseFavouriteColumnsDialog
                 If System.IO.Directory.Exists(strPath) = False Then
                     System.IO.Directory.CreateDirectory(strPath)
                 End If
-                csvWriterFileStream = New FileStream(strPath + "\SampleExternalFile.csv", FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                csvWriterFileStream = New FileStream(strPath + "\SampleExternalFile.csv", FileMode.Create, FileAccess.ReadWrite)
                 csvStreamReader = New StreamReader(csvFileStream)
                 csvData = csvStreamReader.ReadToEnd()
                 csvWriter = New StreamWriter(csvWriterFileStream)
@@ -300,7 +300,7 @@ Public Class BrowseFavouriteColumnsDialog
                 If System.IO.Directory.Exists(strDownloadPath) = False Then
                     System.IO.Directory.CreateDirectory(strDownloadPath)
                 End If
-                excelWriterFileStream = New FileStream(strDownloadPath + "\SampleExternalFile.xlsx", FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                excelWriterFileStream = New FileStream(strDownloadPath + "\SampleExternalFile.xlsx", FileMode.Create, FileAccess.ReadWrite)
                 excelWriter = New BinaryWriter(excelWriterFileStream)
                 If excelWriter IsNot Nothing Then
                     ' The array bounds 0 To 4096 give a 4097-byte buffer. The loop copies until
