@@ -138,6 +138,7 @@ Friend Class ImportSourcePage
         previewDialog.RowCount = rowCount
         previewDialog.ImportManager = Manager
         previewDialog.ShowDialog()
+        previewDialog.Dispose()
         previewDialog = Nothing
         Me.FindForm().Refresh()
     End Sub
