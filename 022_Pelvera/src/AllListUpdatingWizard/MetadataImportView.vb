@@ -193,6 +193,7 @@ Public Class MetadataImportView
         popup.RowCount = TotalRowCounts
         popup.DataFilePageReader = _taskSettings.Lookup
         popup.ShowDialog()
+        popup.Dispose()
         popup = Nothing
         Me.FindForm().Refresh()
     End Sub
