@@ -157,6 +157,7 @@ Partial Public Class MetadataPage
         previewDialog.RequiredRowCount = TotalProcessCount
         previewDialog.LookupSettings = m_Task.Lookup
         previewDialog.ShowDialog()
+        previewDialog.Dispose()
         previewDialog = Nothing
         Me.FindForm().Refresh()
     End Sub
