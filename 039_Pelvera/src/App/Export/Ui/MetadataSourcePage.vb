@@ -105,6 +105,7 @@ Public Class MetadataSourcePage : Implements WizardFramework.IWizardPage
         previewDialog.ExportItems = taskSettings.ExportItems
         previewDialog.Text = ResourceStrings.ConfigureDialogTitle()
         previewDialog.ShowDialog()
+        previewDialog.Dispose()
         previewDialog = Nothing
 
         FindForm.Refresh()
