@@ -260,6 +260,9 @@ Partial Public Class ColumnMappingPage
             If _OffWindowUpdate Then
                 GridView.LockWindowUpdate(Me.ColumnMappingContainer.Handle)
             End If
+            For Each oldControl As Control In ControlPanel.Controls.Cast(Of Control)().ToList()
+                oldControl.Dispose()
+            Next
             ControlPanel.Controls.Clear()
             Me._mappedColumnsList.Clear()
             If templateName Is Nothing Or String.IsNullOrEmpty(templateName) Then
