@@ -1263,6 +1263,9 @@ Namespace App.Scheduling
                     Contracts.GridHelper.LockWindowUpdate(ColumnMappingContainer.Handle)
                 End If
                 ' Rows and specs are rebuilt from scratch on every load.
+                For Each oldControl As Control In ControlPanel.Controls.Cast(Of Control)().ToList()
+                    oldControl.Dispose()
+                Next
                 ControlPanel.Controls.Clear()
                 columnSpecList.Clear()
                 ' Nothing or empty text loads the default entry.
