@@ -219,7 +219,9 @@ Public Class SystemFieldsSettings
         End If
 
         ' This replaces the designer's italic grey placeholder style once the user starts typing.
-        txtcustom.Font = New Font("", 8, FontStyle.Regular)
+        If txtcustom.Font.Style <> FontStyle.Regular OrElse txtcustom.Font.Size <> 8 Then
+            txtcustom.Font = New Font("", 8, FontStyle.Regular)
+        End If
         txtcustom.ForeColor = Color.Black
     End Sub
 
@@ -232,7 +234,9 @@ Public Class SystemFieldsSettings
 
         End If
 
-        txtcustom.Font = New Font("", 8, FontStyle.Regular)
+        If txtcustom.Font.Style <> FontStyle.Regular OrElse txtcustom.Font.Size <> 8 Then
+            txtcustom.Font = New Font("", 8, FontStyle.Regular)
+        End If
         txtcustom.ForeColor = Color.Black
     End Sub
 End Class
