@@ -21,10 +21,10 @@ Public Class RunAsDialog
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If ValidateRunAsUser() = True Then
-            ' Both values are stored trimmed and are kept even when the checks below fail, so read
-            ' them only after an OK result.
+            ' The name is stored trimmed, the password as typed; both are kept even when the checks
+            ' below fail, so read them only after an OK result.
             _userName = txtUserName.Text.Trim()
-            _password = txtPassword.Text.Trim()
+            _password = txtPassword.Text
 
             Try
                 If (StoredCredential.Exists(_userName, StoredCredentialType.Enterprise) = False) Then
@@ -41,9 +41,9 @@ Public Class RunAsDialog
                 End If
 
             Catch ex As Exception
-                ' Any exception is only logged, so the dialog stays open without telling the
-                ' operator.
+                ' Any exception is logged and shown, and the dialog stays open.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, My.Resources.GeneralResouce.ExceptionLogTag, ex.Message)
+                MessageBox.Show(ex.Message, My.Resources.SelectSPListsResource.RunAs, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End If
@@ -63,8 +63,8 @@ Public Class RunAsDialog
             Return False
         End If
 
-        ' Case-sensitive comparison of trimmed text, so "abc " matches "abc".
-        If (String.Compare(txtPassword.Text.Trim(), txtConfirmPassword.Text.Trim(), False, CultureInfo.InvariantCulture) <> 0) Then
+        ' Case-sensitive comparison of the text as typed.
+        If (String.Compare(txtPassword.Text, txtConfirmPassword.Text, False, CultureInfo.InvariantCulture) <> 0) Then
             MessageBox.Show(My.Resources.RunAsUserResource.PasswordNotMatchMsg, My.Resources.SelectSPListsResource.RunAs, MessageBoxButtons.OK, MessageBoxIcon.Information)
             If txtPassword.CanFocus Then txtPassword.Focus()
             Return False
