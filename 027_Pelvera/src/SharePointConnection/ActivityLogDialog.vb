@@ -54,7 +54,8 @@ Public Class ActivityLogDialog
         Set(ByVal Value As AppEnvironmentHost.IActivityLogViewer)
             Me.ActivityViewManager = Value
             ' The viewer must also derive from FormBase, or this cast throws.
-            CType(Me.ActivityViewManager, AppEnvironmentHost.FormBase).Subscribe(processStatusUpdater)
+            Me.ActivityViewBase = CType(Me.ActivityViewManager, AppEnvironmentHost.FormBase)
+            Me.ActivityViewBase.Subscribe(processStatusUpdater)
 
             ' If the viewer is replaced after the first activation, tabs are rebuilt here; before
             ' that, OnActivated builds them.
@@ -62,6 +63,7 @@ Public Class ActivityLogDialog
                 ' Now we can fill the activities..
                 Me.ProcessTabs()
                 Me.Refresh()
+                Me.Navigate()
             End If
         End Set
     End Property
