@@ -69,6 +69,7 @@ Partial Public Class TaskActivityForm
             If FirstActivation Then
                 UpdateCurrentPage()
                 Me.Refresh()
+                SetCurrentTaskInfo()
             End If
 
         End Set
