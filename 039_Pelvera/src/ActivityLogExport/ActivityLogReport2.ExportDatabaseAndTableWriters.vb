@@ -625,14 +625,21 @@ Namespace ActivityLogExport
             Protected Overridable Sub Dispose(ByVal disposing As Boolean)
                 If Not isDisposed Then
                     If disposing Then
-                        ' Only spareConnection is closed here. The per-page connection is closed
-                        ' in OnEndPage.
+                        ' OnEndPage normally closes the per-page connection; one still open after a
+                        ' failed page is closed here with spareConnection.
                         If Not spareConnection Is Nothing Then
                             If spareConnection.State <> ConnectionState.Closed Then
                                 spareConnection.Close()
                             End If
                             spareConnection.Dispose()
                             spareConnection = Nothing
+                        End If
+                        If Not connection Is Nothing Then
+                            If connection.State <> ConnectionState.Closed Then
+                                connection.Close()
+                            End If
+                            connection.Dispose()
+                            connection = Nothing
                         End If
                         If Not dataAdapter Is Nothing Then
                             dataAdapter.Dispose()
