@@ -55,6 +55,15 @@ Public Class CredentialDialogTests
     End Sub
 
     <Fact>
+    Public Sub TheSignedInAccountRunsWithTheLogonsCredentials()
+        Using dialog As New CredentialsForm(False)
+            Assert.Equal(DialogResult.OK, AskAccount(dialog, Environment.UserDomainName & "\" & Environment.UserName, Nothing))
+            Assert.True(dialog.UseCurrentUserContext)
+            Assert.Same(CredentialCache.DefaultCredentials, dialog.GetComputedCredential())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AStoredAccountIsOfferedAgainWithItsPassword()
         Using dialog As New CredentialsForm(True)
             Assert.Equal(DialogResult.OK, AskAccount(dialog, "TEST\bob", "kept"))
