@@ -95,4 +95,23 @@ Public Class UpdaterDialogsTests
         Assert.True(task.UpdateRuleSettings.ApplyImportCondition)
     End Sub
 
+    <Fact>
+    Public Sub AFieldNameAddedAgainWithoutItsSpacesKeepsOneRowAndTakesTheNewType()
+        Dim task As New TaskSettings()
+        Using dialog As New BdcRecordLookup.FieldNameEditorDialog(task)
+            dialog.Show()
+            Application.DoEvents()
+            dialog.FieldNameTextBox.Text = " Region "
+            dialog.FieldTypeComboBox.SelectedIndex = 0
+            dialog.AddButton.PerformClick()
+            dialog.FieldNameTextBox.Text = "Region"
+            dialog.FieldTypeComboBox.SelectedIndex = 1
+            dialog.AddButton.PerformClick()
+            dialog.OKButton.PerformClick()
+            Dim field As FieldNameCollection = Assert.Single(task.FieldNameCollection)
+            Assert.Equal("Region", field.DisplayName)
+            Assert.Equal(dialog.FieldTypeComboBox.Items(1).ToString(), field.FieldType)
+        End Using
+    End Sub
+
 End Class
