@@ -90,6 +90,7 @@ Public Class SharePointLoginForm
             ' Cleared first so that an error message from an earlier attempt cannot choose the
             ' status branch below.
             mException = String.Empty
+            mSuccess = False
             If ValidateTextBox() Then
                 mServicesUrl = Me.URLComboBox.Text.Trim()
                 txtPass = PasswordTextBox.Text
