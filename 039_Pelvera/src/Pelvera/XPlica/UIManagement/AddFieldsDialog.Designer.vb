@@ -176,7 +176,7 @@ Partial Class AddFieldsDialog
         Me.AcceptButton = Me.AddButton
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.CancelButton = Me.CancelButton
+        MyBase.CancelButton = Me.CancelButton
         Me.ClientSize = New System.Drawing.Size(360, 240)
         Me.Controls.Add(Me.FieldTypeComboBox)
         Me.Controls.Add(Me.RemoveButton)
