@@ -59,12 +59,12 @@ Public Class AddFieldsDialog
     End Function
 
     ''' <summary>
-    ''' Changes only the type of the first row whose name equals the untrimmed text box value; the
+    ''' Changes only the type of the first row whose name equals the trimmed text box value; the
     ''' name cell keeps its text.
     ''' </summary>
     Public Function AppendColumnValue(ByVal gridView As DataGridView)
         For rowIndex As Integer = 0 To gridView.Rows.Count - 1
-            If (gridView.Item(0, rowIndex).Value.Equals(FieldNameTextBox.Text)) Then
+            If (gridView.Item(0, rowIndex).Value.Equals(FieldNameTextBox.Text.Trim())) Then
                 gridView.Item(1, rowIndex).Value = FieldTypeComboBox.Text
                 Exit For
             End If
@@ -112,7 +112,7 @@ Public Class AddFieldsDialog
             If String.IsNullOrEmpty(FieldNameTextBox.Text.Trim()) = False Then
                 If CheckForDefaultColumnAlreadyExist() = False Then
                     If CheckColumnAlreadyExist(FieldNameTextBox.Text.Trim(), gridView) = False Then
-                        gridView.Rows.Add(FieldNameTextBox.Text, FieldTypeComboBox.Text)
+                        gridView.Rows.Add(FieldNameTextBox.Text.Trim(), FieldTypeComboBox.Text)
                         FieldNameTextBox.Text = ""
                         FieldTypeComboBox.Text = "System.String"
                         If gridView.Rows.Count > 0 Then
