@@ -280,12 +280,12 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                             End If
                         Next
                     End If
-                    ' The thresholds count characters, not items. AppendLine adds a two-character
-                    ' newline, so a single path like C:\a.txt (8 characters) already reaches 10
-                    ' and gets the generic message.
-                    If FailedToImportList.Length > 0 And FailedToImportList.Length < 10 Then
+                    ' Failed items are counted by line. Ten or more failed items get the generic
+                    ' message instead of the list of paths.
+                    Dim failedItemCount As Integer = FailedToImportList.ToString().Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Length
+                    If failedItemCount > 0 And failedItemCount < 10 Then
                         Me.Invoke(New NotAddedfilesDialog(AddressOf GetDialogResult))
-                    ElseIf FailedToImportList.Length >= 10 Then
+                    ElseIf failedItemCount >= 10 Then
                         Me.Invoke(Function() MessageBox.Show(processStatusUpdater.UpdaterUI, My.Resources.notAddedItemsMessage, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation))
                     End If
                 End If
