@@ -848,11 +848,12 @@ Public Class SelectItemsDialog
                     strResultStatus = ResourceUtils.GetString("NotAddedItem")
                 End If
 
-                If arrValue.Length > 0 And arrValue.Length < 10 Then
+                Dim invalidPathCount As Integer = arrValue.ToString().Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Length
+                If invalidPathCount > 0 And invalidPathCount < 10 Then
                     MessageBox.Show(processStatusUpdater.UpdaterUI, ResourceUtils.GetString("MessSelectedPathIsInvalid") + arrValue.ToString, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     strResultStatus = ResourceUtils.GetString("invalidpath") & strResultStatus & ResourceUtils.GetString("CannotAdd2") + arrValue.ToString
 
-                ElseIf arrValue.Length >= 10 Then
+                ElseIf invalidPathCount >= 10 Then
                     MessageBox.Show(processStatusUpdater.UpdaterUI, ResourceUtils.GetString("MessSelectedPathInvalidView", True), Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     strResultStatus = strResultStatus & ResourceUtils.GetString("SomeInvalidpath")
                 ElseIf Not foldername = String.Empty Then
