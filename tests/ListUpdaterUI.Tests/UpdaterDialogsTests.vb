@@ -114,4 +114,22 @@ Public Class UpdaterDialogsTests
         End Using
     End Sub
 
+    ''' <summary>The rules' Define Field dialog: a name typed with spaces around it is added trimmed, and added again with another type it retypes that one field.</summary>
+    <Fact>
+    Public Sub AFieldNameTypedWithSpacesIsAddedOnceAndRetyped()
+        Dim task As New TaskSettings()
+        Using dialog As New AddFieldsDialog(task)
+            dialog.Show()
+            dialog.FieldNameTextBox.Text = " Region "
+            dialog.FieldTypeComboBox.Text = "Single Line Text"
+            dialog.AddButton.PerformClick()
+            dialog.FieldNameTextBox.Text = " Region "
+            dialog.FieldTypeComboBox.Text = "Number"
+            dialog.AddButton.PerformClick()
+            dialog.OKButton.PerformClick()
+        End Using
+        Dim field As FieldNameCollection = Assert.Single(task.FieldNameCollection)
+        Assert.Equal("Region|Number", field.DisplayName & "|" & field.FieldType)
+    End Sub
+
 End Class
