@@ -334,7 +334,11 @@ Public Class ItemSelectionForm
             Me.ExpandRootNode(Me.SourceTreeView)
         End If
         If (Me.SourceTreeView.SelectedNode IsNot Nothing AndAlso (Not String.IsNullOrEmpty(node.FullPath) And Not String.IsNullOrEmpty(m_selectedListTitle))) Then
-            Me.FolderUrlTextBox.Text = node.FullPath.Replace(m_selectedListTitle, "")
+            If node.FullPath.StartsWith(m_selectedListTitle, StringComparison.Ordinal) Then
+                Me.FolderUrlTextBox.Text = node.FullPath.Substring(m_selectedListTitle.Length)
+            Else
+                Me.FolderUrlTextBox.Text = node.FullPath
+            End If
             If (Me.SourceTreeView.TopNode IsNot Nothing) Then
                 Me.UpToolStripButton.Enabled = Not Me.SourceTreeView.SelectedNode.Equals(Me.SourceTreeView.TopNode)
             End If
