@@ -419,13 +419,14 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                 browser.DocumentText = FailToLoadRes & ex.Message & FrameWorkRes.DefaultErrorHTMLTagEnd
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(TextResources.ApplicationTitle, TextResources.ErrorWhileLoadingResolutionPageview, ex)
             Finally
-                Do While Not browser.IsBusy
-                    If xmlStream IsNot Nothing Then
-                        xmlStream.Close()
-                        xmlStream.Dispose()
-                        xmlStream = Nothing
-                    End If
+                Do While browser.IsBusy
+                    Global.System.Windows.Forms.Application.DoEvents()
                 Loop
+                If xmlStream IsNot Nothing Then
+                    xmlStream.Close()
+                    xmlStream.Dispose()
+                    xmlStream = Nothing
+                End If
             End Try
         End Sub
 
@@ -1846,13 +1847,27 @@ Namespace Pelvera.Dockit.AllList.UIManagement
         ''' </summary>
         Private Function ResizeIcon() As Icon
             Dim smallSize As Size = SystemInformation.SmallIconSize
-            Dim targetIcon As New Bitmap(smallSize.Width, smallSize.Height)
-            Using graphicSource As Graphics = Graphics.FromImage(targetIcon)
-                graphicSource.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                graphicSource.DrawImage(SystemIcons.Information.ToBitmap, New Rectangle(Point.Empty, smallSize))
+            Dim resizedIcon As Icon
+            Using targetIcon As New Bitmap(smallSize.Width, smallSize.Height), sourceBitmap As Bitmap = SystemIcons.Information.ToBitmap
+                Using graphicSource As Graphics = Graphics.FromImage(targetIcon)
+                    graphicSource.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                    graphicSource.DrawImage(sourceBitmap, New Rectangle(Point.Empty, smallSize))
+                End Using
+                ' Icon.FromHandle does not own the handle from GetHicon, so the icon is cloned before
+                ' the handle is destroyed.
+                Dim iconHandle As IntPtr = targetIcon.GetHicon
+                resizedIcon = DirectCast(Icon.FromHandle(iconHandle).Clone, Icon)
+                Try
+                    DestroyIcon(iconHandle)
+                Catch ex As DllNotFoundException
+                    ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+                Catch ex As EntryPointNotFoundException
+                End Try
             End Using
-            Return Icon.FromHandle(targetIcon.GetHicon)
+            Return resizedIcon
         End Function
+
+        Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 
 #End Region
@@ -2350,7 +2365,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                                 row1(DataCaptions.ID) = IIf(dataReader.Item(DataCaptions.FullPath) Is DBNull.Value, "", dataReader.Item(DataCaptions.FullPath))
                                 row1(DataCaptions.Name) = IIf(dataReader.Item(DataCaptions.Name) Is DBNull.Value, "", dataReader.Item(DataCaptions.Name))
                                 row1(DataCaptions.Value) = IIf(dataReader.Item(DataCaptions.Value) Is DBNull.Value, "", dataReader.Item(DataCaptions.Value))
-                                row1(DataCaptions.InfoIcon) = IIf(dataReader.Item(DataCaptions.InfoIcon) Is DBNull.Value, Nothing, _infoIcon)
+                                row1(DataCaptions.InfoIcon) = IIf(dataReader.Item(DataCaptions.InfoIcon) Is DBNull.Value, "", dataReader.Item(DataCaptions.InfoIcon))
                                 row1(DataCaptions.Date) = IIf(dataReader.Item(DataCaptions.Date) Is DBNull.Value, "", dataReader.Item(DataCaptions.Date))
                                 result.Rows.Add(row1)
                                 i += 1
@@ -2505,7 +2520,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                                 row1(DataCaptions.ID) = IIf(dataReader.Item(DataCaptions.FullPath) Is DBNull.Value, "", dataReader.Item(DataCaptions.FullPath))
                                 row1(DataCaptions.Name) = IIf(dataReader.Item(DataCaptions.Name) Is DBNull.Value, "", dataReader.Item(DataCaptions.Name))
                                 row1(DataCaptions.Value) = IIf(dataReader.Item(DataCaptions.Value) Is DBNull.Value, "", dataReader.Item(DataCaptions.Value))
-                                row1(DataCaptions.InfoIcon) = IIf(dataReader.Item(DataCaptions.InfoIcon) Is DBNull.Value, Nothing, _infoIcon)
+                                row1(DataCaptions.InfoIcon) = IIf(dataReader.Item(DataCaptions.InfoIcon) Is DBNull.Value, "", dataReader.Item(DataCaptions.InfoIcon))
                                 row1(DataCaptions.Date) = IIf(dataReader.Item(DataCaptions.Date) Is DBNull.Value, "", dataReader.Item(DataCaptions.Date))
                                 result.Rows.Add(row1)
                                 i += 1
@@ -2722,7 +2737,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                                 row1(DataCaptions.ID) = IIf(dataReader.Item(DataCaptions.FullPath) Is DBNull.Value, "", dataReader.Item(DataCaptions.FullPath))
                                 row1(DataCaptions.Name) = IIf(dataReader.Item(DataCaptions.Name) Is DBNull.Value, "", dataReader.Item(DataCaptions.Name))
                                 row1(DataCaptions.Value) = IIf(dataReader.Item(DataCaptions.Value) Is DBNull.Value, "", dataReader.Item(DataCaptions.Value))
-                                row1(DataCaptions.InfoIcon) = IIf(dataReader.Item(DataCaptions.InfoIcon) Is DBNull.Value, Nothing, _infoIcon)
+                                row1(DataCaptions.InfoIcon) = IIf(dataReader.Item(DataCaptions.InfoIcon) Is DBNull.Value, "", dataReader.Item(DataCaptions.InfoIcon))
                                 row1(DataCaptions.Date) = IIf(dataReader.Item(DataCaptions.Date) Is DBNull.Value, "", dataReader.Item(DataCaptions.Date))
 
                                 result.Rows.Add(row1)
