@@ -344,16 +344,30 @@ Namespace Pelvera.Dockit.UIManagement
 
             Dim iconSize As Size = SystemInformation.SmallIconSize
 
-            Dim bitmapTarget As New Bitmap(iconSize.Width, iconSize.Height)
+            Dim resizedIcon As Icon
 
-            Using g As Graphics = Graphics.FromImage(bitmapTarget)
-                g.InterpolationMode = InterpolationMode.HighQualityBicubic
-                g.DrawImage(SystemIcons.Information.ToBitmap(), New Rectangle(Point.Empty, iconSize))
+            Using bitmapTarget As New Bitmap(iconSize.Width, iconSize.Height), bitmapSource As Bitmap = SystemIcons.Information.ToBitmap()
+                Using g As Graphics = Graphics.FromImage(bitmapTarget)
+                    g.InterpolationMode = InterpolationMode.HighQualityBicubic
+                    g.DrawImage(bitmapSource, New Rectangle(Point.Empty, iconSize))
+                End Using
+                ' Icon.FromHandle does not own the handle from GetHicon, so the icon is cloned before
+                ' the handle is destroyed.
+                Dim iconHandle As IntPtr = bitmapTarget.GetHicon()
+                resizedIcon = CType(Icon.FromHandle(iconHandle).Clone(), Icon)
+                Try
+                    DestroyIcon(iconHandle)
+                Catch ex As DllNotFoundException
+                    ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+                Catch ex As EntryPointNotFoundException
+                End Try
             End Using
 
-            Return Icon.FromHandle(bitmapTarget.GetHicon())
+            Return resizedIcon
 
         End Function
+
+        Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 #End Region
 
