@@ -279,15 +279,29 @@ Namespace Pelvera.XPlica.UIManagement
     ''' </summary>
     Private Function ResizeIcon() As System.Drawing.Icon
       Dim iconSize As Size = SystemInformation.SmallIconSize
-      Dim bitmap As New Bitmap(iconSize.Width, iconSize.Height)
-      Using g As Graphics = Graphics.FromImage(bitmap)
-        ' Bicubic interpolation keeps the shrunken image smoother than the default mode.
-        g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
-        g.DrawImage(SystemIcons.Information.ToBitmap, New Rectangle(Point.Empty, iconSize))
+      Dim resizedIcon As System.Drawing.Icon
+      Using bitmap As New Bitmap(iconSize.Width, iconSize.Height), sourceBitmap As Bitmap = SystemIcons.Information.ToBitmap
+        Using g As Graphics = Graphics.FromImage(bitmap)
+          ' Bicubic interpolation keeps the shrunken image smoother than the default mode.
+          g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+          g.DrawImage(sourceBitmap, New Rectangle(Point.Empty, iconSize))
+        End Using
+        ' Icon.FromHandle does not own the handle from GetHicon, so the icon is cloned before the
+        ' handle is destroyed.
+        Dim iconHandle As IntPtr = bitmap.GetHicon()
+        resizedIcon = CType(System.Drawing.Icon.FromHandle(iconHandle).Clone(), System.Drawing.Icon)
+        Try
+          DestroyIcon(iconHandle)
+        Catch ex As DllNotFoundException
+          ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+        Catch ex As EntryPointNotFoundException
+        End Try
       End Using
 
-      Return System.Drawing.Icon.FromHandle(bitmap.GetHicon())
+      Return resizedIcon
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     ''' <summary>
     ''' Same scaling for any bitmap. The source bitmap is only drawn from and is not changed.
