@@ -82,9 +82,14 @@ Public Class TaskSettingsView
 #Region "Public Methods"
 
     Public Sub UpdateView()
+        Dim selectedCategoryName As String = Nothing
+        If cbColor.SelectedItem IsNot Nothing Then
+            selectedCategoryName = CType(cbColor.SelectedItem, ColorInfo).Name
+        End If
         DeserializeActiveGroups()
-        ' The full load runs only once. Later calls only rebuild the colour list, the run-as
-        ' fields and the visible tab.
+        SetCategoryColor(selectedCategoryName)
+        ' The full load runs only once. Later calls only rebuild the colour list (keeping its
+        ' selection), the run-as fields and the visible tab.
         If Not _isPartialLoad Then
             _taskSettings = DirectCast(Navigator, ITaskContext).TaskSettings
 
@@ -173,7 +178,7 @@ Public Class TaskSettingsView
         End If
         If optCreateSchedule.Checked Then
             If Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) AndAlso _
-            _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) Then
+            _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim, False) Then
                 If txtExportTaskName.ReadOnly Then
                     MessageBox.Show(ADGlobal.abo + txtExportTaskName.Text.Trim + ADGlobal.abp, dialogTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
@@ -191,7 +196,7 @@ Public Class TaskSettingsView
             ElseIf ValidateMonthlySettings() = 0 Then
                 MessageBox.Show(ADGlobal.abt, dialogTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
-            ElseIf (txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password)) AndAlso String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
+            ElseIf txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
                 Dim loginDialog As New Pelvera.Dockit.UIManagement.Dialogs.SchedulePasswordDialog(_taskSettings.ScheduleSettings)
                 If loginDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
                     IsDirty = True
@@ -434,14 +439,14 @@ Public Class TaskSettingsView
                             If trigger.RepeatCount Mod 60 = 0 Then
                                 scheduleText += trigger.RepeatCount / 60 & ADGlobal.aae
                             Else
-                                scheduleText += trigger.RepeatCount + ADGlobal.aaf
+                                scheduleText += trigger.RepeatCount & ADGlobal.aaf
                             End If
                             scheduleText += ADGlobal.aag
                             scheduleText += dtpStartTime.Value.ToShortTimeString + ADGlobal.aah
                             If trigger.RepeatDuration Mod 60 = 0 Then
                                 scheduleText += trigger.RepeatDuration / 60 & ADGlobal.aae
                             Else
-                                scheduleText += trigger.RepeatDuration + ADGlobal.aaf
+                                scheduleText += trigger.RepeatDuration & ADGlobal.aaf
                             End If
                         Else
                             scheduleText = ADGlobal.aai + dtpStartTime.Value.ToString(ADGlobal.zz)
@@ -512,15 +517,15 @@ Public Class TaskSettingsView
 
                     Try
                         ' Start and end dates are appended only for indexes 0 to 2. The end date
-                        ' is added only when HasEndDate is set, EndDateTime is neither empty nor
-                        ' CStr(ADGlobal.zc), and the end falls on or after the start day.
+                        ' is added only when HasEndDate is set, EndDateTime is not CStr(ADGlobal.zc),
+                        ' and the end falls on or after the start day.
                         If cmbScheduledTask.SelectedIndex < 3 Then
                             If trigger.StartDateTime.ToString <> "" Then
                                 trigger.StartDateTime.ToString(ADGlobal.zz)
                                 scheduleText += ADGlobal.aax & trigger.StartDateTime.ToShortDateString
                             End If
                             If trigger.StartDateTime.ToString <> "" Then
-                                If trigger.HasEndDate And trigger.EndDateTime <> "" And trigger.EndDateTime <> CStr(ADGlobal.zc) Then
+                                If trigger.HasEndDate And trigger.EndDateTime <> CStr(ADGlobal.zc) Then
                                     If (DateDiff(DateInterval.Day, trigger.StartDateTime, trigger.EndDateTime) >= 0 And trigger.HasEndDate) Then
                                         Dim endDate As String = trigger.EndDateTime.ToString(ADGlobal.zz)
                                         scheduleText += ADGlobal.aay & endDate
@@ -693,7 +698,7 @@ Public Class TaskSettingsView
             scheduleTriggerList = New List(Of PelveraTaskScheduler.ScheduleTrigger)
             scheduledTrigger = New PelveraTaskScheduler.ScheduleTrigger
             ' The first existing trigger is edited in place. The freshly built trigger is kept
-            ' only when Triggers is Nothing, at 1491.
+            ' only when Triggers is Nothing or empty, at 1491.
             If Not _taskSettings.ScheduleSettings.Triggers Is Nothing Then
                 If _taskSettings.ScheduleSettings.Triggers.Count > 0 Then
                     scheduledTrigger = _taskSettings.ScheduleSettings.Triggers(0)
@@ -752,7 +757,7 @@ Public Class TaskSettingsView
                 Case 3
                     scheduledTrigger.StartDateTime = Convert.ToDateTime(String.Format(ADGlobal.aaa, dtpOnce.Value.Date.ToShortDateString, dtpStartTime.Value.ToString(ADGlobal.zz)))
             End Select
-            If _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            If _taskSettings.ScheduleSettings.Triggers Is Nothing OrElse _taskSettings.ScheduleSettings.Triggers.Count = 0 Then
                 scheduleTriggerList.Add(scheduledTrigger)
                 _taskSettings.ScheduleSettings.Triggers = scheduleTriggerList
             End If
@@ -860,9 +865,8 @@ Public Class TaskSettingsView
         If cmbScheduledTask.Text = ADGlobal.zd And _
         optDay.Checked = True Then
 
-            ' With no trigger list, the day is accepted without a check. With a list present,
-            ' Triggers(0) must exist.
-            If _taskSettings.ScheduleSettings.Triggers IsNot Nothing Then
+            ' With no trigger list or an empty one, the day is accepted without a check.
+            If _taskSettings.ScheduleSettings.Triggers IsNot Nothing AndAlso _taskSettings.ScheduleSettings.Triggers.Count > 0 Then
                 Dim trigger As Object
                 Dim months() As String
                 trigger = _taskSettings.ScheduleSettings.Triggers(0)
