@@ -81,7 +81,12 @@ Public Class TaskSettingsView
 
     Public Sub UpdateView()
         'EDT#195
+        Dim selectedCategoryName As String = Nothing
+        If cbColor.SelectedItem IsNot Nothing Then
+            selectedCategoryName = CType(cbColor.SelectedItem, ColorInfo).Name
+        End If
         DeserializeActiveGroups()
+        SetCategoryColor(selectedCategoryName)
         ' This runs on the first load only. Later calls, such as returning to this page, keep the
         ' user's edits and only refresh the run-as and credential controls.
         If (Not _isPartialLoad) Then
@@ -266,7 +271,7 @@ Public Class TaskSettingsView
 
         If optCreateSchedule.Checked Then
 
-            If Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim()) AndAlso _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim()) Then
+            If Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim()) AndAlso _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim(), False) Then
 
                 If txtExportTaskName.ReadOnly = True Then
                     MessageBox.Show(ad.abo & txtExportTaskName.Text.Trim() & ad.abp, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -295,9 +300,9 @@ Public Class TaskSettingsView
                 Return False
             End If
 
-            ' The dialog appears only when the stored schedule password is empty. OK saves and
-            ' accepts the page; Cancel rejects it without saving.
-            If (txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password)) AndAlso String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
+            ' The dialog appears when the run-as account changed or no schedule password is stored.
+            ' OK saves and accepts the page; Cancel rejects it without saving.
+            If txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
                 'EDT#1624 - Scheduler not working 
                 Dim objSchedulePasswordDialog As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
                 If objSchedulePasswordDialog.ShowDialog(FindForm()) = DialogResult.OK Then
@@ -799,7 +804,7 @@ Public Class TaskSettingsView
                             scheduleText += ad.aax & trigger.StartDateTime.ToShortDateString
                         End If
                         If Not trigger.StartDateTime.ToString() = "" Then
-                            If trigger.HasEndDate And trigger.EndDateTime <> "" And trigger.EndDateTime <> CDate(ad.zc) Then
+                            If trigger.HasEndDate And trigger.EndDateTime <> CDate(ad.zc) Then
                                 ' The end date is shown only when it is not before the start date.
                                 If DateDiff(DateInterval.Day, trigger.StartDateTime, trigger.EndDateTime) >= 0 And trigger.HasEndDate = True Then
                                     Dim strEnd = trigger.EndDateTime.ToString(ad.zz())
@@ -1038,9 +1043,9 @@ Public Class TaskSettingsView
                 Case Else
             End Select
 
-            ' An existing first trigger was edited in place above, so only a missing list needs
-            ' the new trigger attached.
-            If _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            ' An existing first trigger was edited in place above, so only a missing or empty list
+            ' needs the new trigger attached.
+            If _taskSettings.ScheduleSettings.Triggers Is Nothing OrElse _taskSettings.ScheduleSettings.Triggers.Count = 0 Then
                 listSchedule.Add(trigger)
                 _taskSettings.ScheduleSettings.Triggers = listSchedule
             End If
@@ -1152,10 +1157,10 @@ Public Class TaskSettingsView
     ''' 0 when the day exists in none of the chosen months this year, and 1 otherwise.
     ''' </summary>
     Private Function ValidateMonthlySettings() As Integer
-        Dim iMonthCount As Integer
+        Dim iMonthCount As Integer = -1
         If cmbScheduledTask.Text = ad.zd And optDay.Checked Then
             Dim bFlag As Boolean = True
-            If Not _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            If Not _taskSettings.ScheduleSettings.Triggers Is Nothing AndAlso _taskSettings.ScheduleSettings.Triggers.Count > 0 Then
                 Dim schedulerTrigger As Object = _taskSettings.ScheduleSettings.Triggers(0)
                 If Not CallByName(schedulerTrigger, ad.ze, CallType.Get) Is Nothing Then
                     Dim strMonths() As String = CType(CallByName(CallByName(schedulerTrigger, ad.ze, CallType.Get), ad.zf, CallType.Method, New Char() {"|"c}), String())
