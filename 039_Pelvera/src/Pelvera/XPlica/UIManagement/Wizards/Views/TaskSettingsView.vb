@@ -72,9 +72,14 @@ Public Class TaskSettingsView
             End If
         End If
 
-        ' This rebuilds the category list on every call. The selection is restored from the
-        ' settings only on the first load below.
+        ' This rebuilds the category list on every call, keeping its selection. The selection is
+        ' taken from the settings on the first load below.
+        Dim selectedCategoryName As String = Nothing
+        If cbColor.SelectedItem IsNot Nothing Then
+            selectedCategoryName = DirectCast(cbColor.SelectedItem, ColorInfo).Name
+        End If
         DeserializeActiveGroups()
+        SetCategoryColor(selectedCategoryName)
         ' The one-time setup below runs only on the first UpdateView. Later loads, for example
         ' after Back, keep what the user has already entered.
         If Not _isPartialLoad Then
@@ -274,10 +279,11 @@ Public Class TaskSettingsView
                 MessageBox.Show(ErrorMessages.InvalidDate, title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
-            ' The password dialog opens only when no schedule password is stored. After OK it
+            ' The password dialog opens when the run-as account changed or no schedule password is
+            ' stored. After OK it
             ' saves through Update and returns, and Update applies the same in-progress reset that
             ' appears below.
-            If (txtRunAs.Text.Trim <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password)) AndAlso String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
+            If txtRunAs.Text.Trim <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
                 Dim f As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
                 If f.ShowDialog(CType(Me.FindForm(), IWin32Window)) <> DialogResult.OK Then
                     Return False
