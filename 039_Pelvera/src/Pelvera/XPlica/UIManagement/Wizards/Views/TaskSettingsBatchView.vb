@@ -122,7 +122,12 @@ Partial Public Class TaskSettingsBatchView
 
         ' To make disable RunLater/Schedule if it is new batch subtask.
 
+        Dim selectedCategoryName As String = Nothing
+        If cbColor.SelectedItem IsNot Nothing Then
+            selectedCategoryName = DirectCast(cbColor.SelectedItem, ColorInfo).Name
+        End If
         DeserializeActiveGroups()
+        SetCategoryColor(selectedCategoryName)
 
         ' The full load runs once per view instance. Later calls only rebuild the category list
         ' and refresh Run As, so values the user has typed are not reset when navigating back.
@@ -388,7 +393,7 @@ Partial Public Class TaskSettingsBatchView
 
             If ((txtRunAs.Text.Trim <> _userName) Or _
               (_taskSettings.ScheduleSettings.UserName <> _userName) Or _
-              (String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password))) AndAlso String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
+              (String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password))) Then
 
                 ' The dialog edits _taskSettings.ScheduleSettings directly. OK saves the page
                 ' through Update and returns at once, so the batch-subtask step below is not run
