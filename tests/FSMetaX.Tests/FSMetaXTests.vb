@@ -193,6 +193,25 @@ Public Class FSMetaXTests
     End Sub
 
     <Fact>
+    Public Sub GenerateWritesOnlyTheFilesOfTheChosenFileType()
+        Dim source As String = MakeSourceFolder()
+        Dim form As MainForm = ShowMainForm()
+        Try
+            ' A Word property chosen for the metadata file sits under its file type's group.
+            Dim wordGroup As New ListViewGroup(".docx", ".docx")
+            form.DetailsListView.Groups.Add(wordGroup)
+            form.DetailsListView.Items.Add(New ListViewItem("Title", 3, wordGroup))
+            Dim output As String = GenerateMetadataFile(form, source, "ProjectCode")
+            Dim metadataFile As String = Directory.GetFiles(output).Single(Function(f) Path.GetFileName(f).StartsWith("metadata"))
+            Dim lines As String() = File.ReadAllLines(metadataFile)
+            Assert.Single(lines, Function(l) l.Contains(Path.Combine(source, "letter.docx")))
+            Assert.DoesNotContain(lines, Function(l) l.Contains(Path.Combine(source, "budget.xlsx")) OrElse l.Contains(Path.Combine(source, "notes.txt")))
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CustomPropertyDialogAddsNamesAndRefusesAnEmptyOne()
         Dim dialog As New CustomPropertyDialog()
         dialog.Show()
