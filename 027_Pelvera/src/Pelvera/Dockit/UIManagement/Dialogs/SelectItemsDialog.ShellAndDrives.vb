@@ -337,6 +337,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                                 SourceListView.Clear()
                             End If
                         End If
+                        Return
                     End If
                     ' The tree's FullPath is mapped back to a real location, either by trimming a
                     ' known leading segment or by falling back to the node's Tag.
@@ -427,11 +428,11 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                             NewItem.Tag = dr.Name
                             NewItem.SubItems.Add(strType)
                             If Err.Number Then NewItem.SubItems.Add(bo.ya)
-                            ' TotalSize and AvailableFreeSpace throw for a drive that is not
-                            ' ready. The per-drive catch logs it, and that drive gets no list row.
-                            NewItem.SubItems.Add(Pelvera.Dockit.Importing.Model.IO.File.StrFormatByteSize(dr.TotalSize))
+                            ' A drive that is not ready shows bo.qc instead of its sizes, which
+                            ' it cannot report.
+                            NewItem.SubItems.Add(If(dr.IsReady, Pelvera.Dockit.Importing.Model.IO.File.StrFormatByteSize(dr.TotalSize), bo.qc()))
                             If Err.Number Then NewItem.SubItems.Add(bo.qc)
-                            NewItem.SubItems.Add(Pelvera.Dockit.Importing.Model.IO.File.StrFormatByteSize(dr.AvailableFreeSpace))
+                            NewItem.SubItems.Add(If(dr.IsReady, Pelvera.Dockit.Importing.Model.IO.File.StrFormatByteSize(dr.AvailableFreeSpace), bo.qc()))
                             If Err.Number Then NewItem.SubItems.Add(bo.qc)
                             SourceListView.Items.Add(NewItem)
                         End If
