@@ -532,9 +532,8 @@ Public Class ImportForm
         Try
             alllDrives = DriveInfo.GetDrives()
             For Each allDrive As DriveInfo In alllDrives
-                ' TotalSize and AvailableFreeSpace throw IOException for a drive that is not
-                ' ready. The catch only logs it, so that drive keeps the tree node added above but
-                ' gets no list item.
+                ' A drive that is not ready shows UiText.cyk() instead of its sizes; any other
+                ' failure is only logged.
                 Try
 
                     Select Case allDrive.DriveType
@@ -581,15 +580,14 @@ Public Class ImportForm
                         ' 1024*1024*1024 is 1,073,741,824, which still fits in an Integer. For
                         ' example, 256,060,514,304 bytes divided by that is about 238.47 before
                         ' formatting with UiText.dht().
-                        lvitem.SubItems.Add(Format(allDrive.TotalSize / (1024 * 1024 * 1024), UiText.dht()) & UiText.ddw())
+                        lvitem.SubItems.Add(If(allDrive.IsReady, Format(allDrive.TotalSize / (1024 * 1024 * 1024), UiText.dht()) & UiText.ddw(), UiText.cyk()))
                         If Err.Number <> 0 Then lvitem.SubItems.Add(UiText.cyk())
-                        lvitem.SubItems.Add(Format(allDrive.AvailableFreeSpace / (1024 * 1024 * 1024), UiText.dhu()))
+                        lvitem.SubItems.Add(If(allDrive.IsReady, Format(allDrive.AvailableFreeSpace / (1024 * 1024 * 1024), UiText.dhu()), UiText.cyk()))
                         If Err.Number <> 0 Then lvitem.SubItems.Add(UiText.cyk())
                         SourceListView.Items.Add(lvitem)
                     End If
 
                 Catch ex As Exception
-                    'catch the error when floppy without disk
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.dew(), UiText.dhv(), ex.Message)
                 End Try
             Next
