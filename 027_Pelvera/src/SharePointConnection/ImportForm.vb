@@ -1731,17 +1731,17 @@ Public Class ImportForm
                 Case UiText.ddu()
                     ' The unit suffixes UiText.ddv() and UiText.ddw() that the loaders append are
                     ' removed before parsing.
-                    txt_x = txt_x.Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
-                    txt_y = txt_y.Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
+                    txt_x = If(txt_x, "").Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
+                    txt_y = If(txt_y, "").Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
                     Dim dbl_x As Double
                     Dim dbl_y As Double
                     ' And evaluates both TryParse calls every time; the numeric path is taken only
                     ' when both succeed.
                     If Double.TryParse(txt_x, NumberStyles.Any, CultureInfo.CurrentCulture, dbl_x) And Double.TryParse(txt_y, NumberStyles.Any, CultureInfo.CurrentCulture, dbl_y) Then
-                        ' The difference is rounded to an Integer. 2.5 against 1 gives CInt(1.5) =
-                        ' 2, but 1.2 against 1.4 gives CInt(-0.2) = 0, so values less than half a
+                        ' The sign of the rounded difference. 2.5 against 1 gives Round(1.5) = 2,
+                        ' but 1.2 against 1.4 gives Round(-0.2) = 0, so values less than half a
                         ' unit apart compare as equal.
-                        result = CInt(dbl_x - dbl_y)
+                        result = Math.Sign(Math.Round(dbl_x - dbl_y))
                     Else
                         result = 0
                     End If
@@ -1749,7 +1749,7 @@ Public Class ImportForm
                     Dim d1 As Double
                     Dim d2 As Double
                     If Double.TryParse(txt_x, NumberStyles.Any, CultureInfo.CurrentCulture, d1) And Double.TryParse(txt_y, NumberStyles.Any, CultureInfo.CurrentCulture, d2) Then
-                        result = CInt(d1 - d2)
+                        result = Math.Sign(Math.Round(d1 - d2))
                     Else
                         ' If either side is not numeric, the culture-sensitive String.Compare is
                         ' used.
