@@ -609,12 +609,12 @@ Public Class FileBrowserForm
                         End If
                         ' Bytes to GiB by 1024³ = 1073741824. A 500107862016-byte drive gives
                         ' about 465.76 before formatting, plus the suffix ListItemComparer strips
-                        ' when sorting.
-                        item.SubItems.Add(Format(drive.TotalSize / 1073741824, Strings2.dby) & Strings2.cya)
+                        ' when sorting. A drive that is not ready shows Strings2.ctj instead.
+                        item.SubItems.Add(If(drive.IsReady, Format(drive.TotalSize / 1073741824, Strings2.dby) & Strings2.cya, Strings2.ctj))
                         If Err.Number <> 0 Then
                             item.SubItems.Add(Strings2.ctj)
                         End If
-                        item.SubItems.Add(Format(drive.AvailableFreeSpace / 1073741824, Strings2.dbz))
+                        item.SubItems.Add(If(drive.IsReady, Format(drive.AvailableFreeSpace / 1073741824, Strings2.dbz), Strings2.ctj))
                         If Err.Number <> 0 Then
                             item.SubItems.Add(Strings2.ctj)
                         End If
