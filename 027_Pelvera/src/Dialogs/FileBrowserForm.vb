@@ -76,16 +76,16 @@ Public Class FileBrowserForm
                 Case Strings2.cxy
                     ' The unit suffixes added when the list is filled are stripped so the numbers
                     ' can parse.
-                    firstText = firstText.Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
-                    secondText = secondText.Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
+                    firstText = If(firstText, "").Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
+                    secondText = If(secondText, "").Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
                     Dim firstSize, secondSize As Double
                     If Double.TryParse(firstText, NumberStyles.Any, _
                                        CultureInfo.CurrentCulture, firstSize) And _
                         Double.TryParse(secondText, NumberStyles.Any, _
                                         CultureInfo.CurrentCulture, secondSize) Then
-                        ' CInt rounds the difference, so values closer than 0.5 compare equal: 2.3
-                        ' against 2.1 gives 0.
-                        result = CInt(firstSize - secondSize)
+                        ' The sign of the rounded difference, so values closer than 0.5 compare
+                        ' equal: 2.3 against 2.1 gives 0.
+                        result = Math.Sign(Math.Round(firstSize - secondSize))
                     Else
                         result = 0
                     End If
@@ -95,7 +95,7 @@ Public Class FileBrowserForm
                                        CultureInfo.CurrentCulture, firstNumber) And _
                         Double.TryParse(secondText, NumberStyles.Any, _
                                         CultureInfo.CurrentCulture, secondNumber) Then
-                        result = CInt(firstNumber - secondNumber)
+                        result = Math.Sign(Math.Round(firstNumber - secondNumber))
                     Else
                         ' Non-numeric text falls back to a culture-aware string comparison, where
                         ' Nothing sorts before any string.
