@@ -14,6 +14,11 @@ Public Class CategoriesList
     Private IsButtonNeeded As Boolean = True
     Private _CategoryInformation As ColorInfo
     Private _colorList As New List(Of String)
+    ''' <summary>
+    ''' Names of category elements whose colour could not be read. They are not shown in the grid
+    ''' and are kept in the file when the grid is saved.
+    ''' </summary>
+    Private _skippedNames As New List(Of String)
 #End Region
 
 #Region "Constructor"
@@ -72,23 +77,28 @@ Public Class CategoriesList
                             Dim newRow As New DataGridViewRow()
                             Dim newImage As New System.Drawing.Bitmap(20, 15)
                             Using g As Graphics = Graphics.FromImage(newImage)
-                                Dim _color As Color = New Color()
-                                ' A missing attribute or an unparsable colour name throws here.
-                                ' The outer Catch logs it and stops loading, but rows already
-                                ' added stay in the grid.
-                                _color = DirectCast(New ColorConverter().ConvertFromString(node.Attributes(STR_ColorName).Value), Color)
-                                Dim br As New SolidBrush(_color)
-                                ' The fill is clipped to the 20x15 bitmap. The border covers
-                                ' pixels 3 to 19 across and 3 to 14 down.
-                                g.FillRectangle(br, 3, 3, 20, 15)
-                                g.DrawRectangle(SystemPens.WindowText, 3, 3, 16, 11)
-                                newRow.CreateCells(CategoriesGrid, newImage, node.Attributes(STR_Name).Value)
-                                ' The row Tag holds the colour name string. Combo items are
-                                ' matched to rows by comparing this against ColorInfo.Name, and it
-                                ' is written back to the XML as is.
-                                newRow.Tag = node.Attributes(STR_ColorName).Value
-                                CategoriesGrid.Rows.Add(newRow)
-                                br.Dispose()
+                                Try
+                                    Dim _color As Color = New Color()
+                                    ' A missing attribute or an unparsable colour name throws
+                                    ' here. It is logged, that element is skipped and its name
+                                    ' kept in _skippedNames, and loading goes on.
+                                    _color = DirectCast(New ColorConverter().ConvertFromString(node.Attributes(STR_ColorName).Value), Color)
+                                    Dim br As New SolidBrush(_color)
+                                    ' The fill is clipped to the 20x15 bitmap. The border covers
+                                    ' pixels 3 to 19 across and 3 to 14 down.
+                                    g.FillRectangle(br, 3, 3, 20, 15)
+                                    g.DrawRectangle(SystemPens.WindowText, 3, 3, 16, 11)
+                                    newRow.CreateCells(CategoriesGrid, newImage, node.Attributes(STR_Name).Value)
+                                    ' The row Tag holds the colour name string. Combo items
+                                    ' are matched to rows by comparing this against
+                                    ' ColorInfo.Name, and it is written back to the XML as is.
+                                    newRow.Tag = node.Attributes(STR_ColorName).Value
+                                    CategoriesGrid.Rows.Add(newRow)
+                                    br.Dispose()
+                                Catch loadEx As Exception
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog(STR_CategoriesListCaption, STR_DeserialCategoryErr, loadEx.Message)
+                                    _skippedNames.Add(node.GetAttribute(STR_Name))
+                                End Try
                             End Using
                         Next
                     End If
@@ -152,7 +162,7 @@ Public Class CategoriesList
                         Exit For
                     End If
                 Next
-                If Not isNodeExist Then
+                If Not isNodeExist AndAlso Not _skippedNames.Contains(element.GetAttribute(STR_Name)) Then
                     deleteNodeList.Add(element)
                 End If
             Next
@@ -275,7 +285,9 @@ Public Class CategoriesList
                 bounds.Height = (e.Bounds.Height - 5)
                 ' More Colors holds an empty Color, so it is drawn as text only.
                 If color.Name <> STR_MoreColors Then
-                    e.Graphics.FillRectangle(New SolidBrush(color.Color), bounds)
+                    Using swatchBrush As New SolidBrush(color.Color)
+                        e.Graphics.FillRectangle(swatchBrush, bounds)
+                    End Using
                     e.Graphics.DrawRectangle(SystemPens.WindowText, bounds)
                 End If
 
@@ -331,9 +343,19 @@ Public Class CategoriesList
                             Next
                         End If
                     Else
-                        ' Setting the index raises this handler again for Black, which applies to
-                        ' the selected row like any other pick.
-                        cbColor.SelectedIndex = 0
+                        ' When the dialog is cancelled, the selected row's own colour is selected
+                        ' again, so the row keeps its colour. Without a selected row, item 0 is
+                        ' selected.
+                        If CategoriesGrid.SelectedRows.Count > 0 Then
+                            For Each info As Object In cbColor.Items
+                                If CType(info, ColorInfo).Name = CategoriesGrid.SelectedRows(0).Tag Then
+                                    cbColor.SelectedItem = info
+                                    Exit For
+                                End If
+                            Next
+                        Else
+                            cbColor.SelectedIndex = 0
+                        End If
                     End If
 
                 ElseIf Not CategoriesGrid.SelectedRows.Count <= 0 Then
