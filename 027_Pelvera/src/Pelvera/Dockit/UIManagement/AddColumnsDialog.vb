@@ -34,8 +34,7 @@ Public Class AddColumnsDialog
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         _column.Clear()
         For Each str As String In txtdestination.Lines
-            ' Checked before trimming, so a line of only spaces is kept as an empty string.
-            If Not String.IsNullOrEmpty(str) Then
+            If Not String.IsNullOrEmpty(str.Trim()) Then
                 _column.Add(str.Trim())
             End If
         Next
