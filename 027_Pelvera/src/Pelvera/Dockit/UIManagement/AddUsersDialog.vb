@@ -20,7 +20,7 @@ Public Class AddUsersDialog
         ' Cleared in place, so the caller's own list receives the edited names.
         _usersList.Clear()
         For Each str As String In txtdestination.Lines
-            If Not String.IsNullOrEmpty(str) Then
+            If Not String.IsNullOrEmpty(str.Trim()) Then
                 _usersList.Add(str.Trim())
             End If
         Next
