@@ -63,6 +63,7 @@ Public Class ColumnMappingForm2
 					' TrimStart removes every leading "=", so "==A" becomes "A".
 					txtSource.Text = frm.Formula.TrimStart(New Char() {"="c})
 				End If
+				frm.Dispose()
 			Else
 				MessageBox.Show("Select SharePoint Column to which data needs to be archived")
 			End If
