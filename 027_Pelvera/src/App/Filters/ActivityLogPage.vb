@@ -29,6 +29,7 @@ Partial Public Class ActivityLogPage
         dlg.Text = Pelvera.DocKIT.UIManagement.Resources.Caption.ACTIVITYLOGDIALOGCAPTIONS
         dlg.BannerText = Pelvera.DocKIT.UIManagement.Resources.Messages.ACTIVITYLOG
         dlg.ShowDialog(Me)
+        dlg.Dispose()
         dlg = Nothing
     End Sub
 #End Region
