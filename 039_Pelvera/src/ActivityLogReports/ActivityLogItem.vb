@@ -143,6 +143,7 @@ Namespace ActivityLogReports
         Public Sub LoadActivityLogViewerDialog(ByVal controller As IActivityLogController, ByVal viewer As IActivityLogViewer) Implements IActivityLogView.LoadActivityLogViewerDialog
             Dim winActivity As New ActivityLogViewerDialog(controller, viewer)
             winActivity.ShowDialog(Me)
+            winActivity.Dispose()
             winActivity = Nothing
         End Sub
 
