@@ -394,6 +394,7 @@ Namespace Pelvera.XPlica.UIManagement
             Dim logViewerDialog As New Dials.ActivityLogViewerDialog(controller, viewer)
             ' The dialog is modal, so this call returns only after the viewer dialog is closed.
             logViewerDialog.ShowDialog()
+            logViewerDialog.Dispose()
         End Sub
 
         ''' <summary>
