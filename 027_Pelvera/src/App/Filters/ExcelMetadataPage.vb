@@ -134,6 +134,7 @@ Partial Class ExcelMetadataPage
         metadataView.RecordCount = _RecordCount
         metadataView.PagewiseReader = _PagewiseReader
         metadataView.ShowDialog()
+        metadataView.Dispose()
         metadataView = Nothing
         Me.FindForm.Refresh()
     End Sub
