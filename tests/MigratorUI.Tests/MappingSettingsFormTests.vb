@@ -49,7 +49,7 @@ Public Class MappingSettingsFormTests
         Dim windowTimer As New Timer With {.Interval = 200}
         AddHandler windowTimer.Tick, Sub()
                                          Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
-                                         If window Is Nothing Then Return
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
                                          windowTimer.Stop()
                                          Try
                                              window.NavigationTreeView.Nodes(3).Nodes.Add("Contoso columns", "Contoso columns")
@@ -93,7 +93,7 @@ Public Class MappingSettingsFormTests
         Dim windowTimer As New Timer With {.Interval = 200}
         AddHandler windowTimer.Tick, Sub()
                                          Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
-                                         If window Is Nothing Then Return
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
                                          windowTimer.Stop()
                                          Try
                                              window.NavigationTreeView.Nodes(0).Nodes.Add("Contoso domains", "Contoso domains")
@@ -138,7 +138,7 @@ Public Class MappingSettingsFormTests
         Dim windowTimer As New Timer With {.Interval = 200}
         AddHandler windowTimer.Tick, Sub()
                                          Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
-                                         If window Is Nothing Then Return
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
                                          windowTimer.Stop()
                                          Try
                                              window.NavigationTreeView.Nodes(6).Nodes.Add("Contoso lists", "Contoso lists")
@@ -172,7 +172,7 @@ Public Class MappingSettingsFormTests
         Dim windowTimer As New Timer With {.Interval = 200}
         AddHandler windowTimer.Tick, Sub()
                                          Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
-                                         If window Is Nothing Then Return
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
                                          windowTimer.Stop()
                                          Try
                                              window.NavigationTreeView.Nodes(2).Nodes.Add("Contoso permissions", "Contoso permissions")

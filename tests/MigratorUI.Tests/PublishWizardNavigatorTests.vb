@@ -139,6 +139,7 @@ Public Class PublishWizardNavigatorTests
         ' The window is modal inside the wizard: a second timer works it from the window's message loop.
         Dim windowTimer As New Timer With {.Interval = 200}
         AddHandler windowTimer.Tick, Sub()
+                                         If Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
                                          windowTimer.Stop()
                                          Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().Single()
                                          Try
