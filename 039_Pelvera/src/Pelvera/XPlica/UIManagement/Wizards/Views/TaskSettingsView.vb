@@ -256,7 +256,7 @@ Public Class TaskSettingsView
             End If
         End If
         If optCreateSchedule.Checked Then
-            If (Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim)) AndAlso _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) Then
+            If (Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim)) AndAlso _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim, False) Then
                 If txtExportTaskName.ReadOnly Then
                     MessageBox.Show(ErrorMessages.ScheduleTaskNot & txtExportTaskName.Text.Trim & ErrorMessages.ScheduleTaskNotReoccur, title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
