@@ -362,7 +362,7 @@ Partial Public Class TaskSettingsBatchView
         If optCreateSchedule.Checked Then
             _originalTaskName = txtExportTaskName.Text.Trim
             If Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) AndAlso _
-                _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) Then
+                _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim, False) Then
                 If txtExportTaskName.ReadOnly Then
                     MessageBox.Show(ErrorCaption38 & txtExportTaskName.Text.Trim & ErrorCaption39, _
                                         caption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
