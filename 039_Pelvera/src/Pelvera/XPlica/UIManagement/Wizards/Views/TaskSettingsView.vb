@@ -1239,8 +1239,8 @@ Public Class TaskSettingsView
                     Exit Select
             End Select
             ' An existing trigger list already holds the trigger edited above, so a new list is
-            ' attached only when none existed.
-            If _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            ' attached only when none existed or it was empty.
+            If _taskSettings.ScheduleSettings.Triggers Is Nothing OrElse _taskSettings.ScheduleSettings.Triggers.Count = 0 Then
                 triggerList.Add(trigger)
                 _taskSettings.ScheduleSettings.Triggers = triggerList
             End If
@@ -1262,14 +1262,13 @@ Public Class TaskSettingsView
 
     ''' <summary>
     ''' This returns -1 unless Monthly by day is chosen, 1 when the day exists in at least one
-    ''' selected month and 0 otherwise. With no triggers stored, it reaches Return 0 and the caller
-    ''' reports an invalid date.
+    ''' selected month and 0 otherwise. With no triggers stored, it returns -1.
     ''' </summary>
     Private Function ValidateMonthlySettings() As Integer
         If cmbScheduledTask.Text = LocalText.IMonthlyRunSchedule And optDay.Checked Then
             Dim b As Boolean = True
             Dim daylist() As String
-            If Not _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            If Not _taskSettings.ScheduleSettings.Triggers Is Nothing AndAlso _taskSettings.ScheduleSettings.Triggers.Count > 0 Then
                 Dim t As Object = _taskSettings.ScheduleSettings.Triggers(0)
                 If Not t.SelectedMonths Is Nothing Then
                     daylist = t.SelectedMonths.Split(New Char() {"|"c})
@@ -1292,7 +1291,7 @@ Public Class TaskSettingsView
         Else
             Return -1
         End If
-        Return 0
+        Return -1
     End Function
 
     ''' <summary>
