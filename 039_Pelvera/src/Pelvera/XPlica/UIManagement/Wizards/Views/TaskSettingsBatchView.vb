@@ -1503,8 +1503,8 @@ Partial Public Class TaskSettingsBatchView
         End Select
 
         ' When a first trigger already exists, it was edited in place above. A new list is
-        ' therefore assigned only when the settings had no trigger list at all.
-        If _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+        ' therefore assigned only when the settings had no trigger list or an empty one.
+        If _taskSettings.ScheduleSettings.Triggers Is Nothing OrElse _taskSettings.ScheduleSettings.Triggers.Count = 0 Then
             triggers.Add(Schedule)
             _taskSettings.ScheduleSettings.Triggers = triggers
         End If
@@ -1540,7 +1540,7 @@ Partial Public Class TaskSettingsBatchView
         If cmbScheduledTask.Text = "Monthly" And optDay.Checked Then
             Dim isValid As Boolean = True
 
-            If (_taskSettings.ScheduleSettings.Triggers IsNot Nothing) Then
+            If (_taskSettings.ScheduleSettings.Triggers IsNot Nothing) AndAlso _taskSettings.ScheduleSettings.Triggers.Count > 0 Then
                 Dim Schedule As Object = _taskSettings.ScheduleSettings.Triggers(0)
                 If Schedule.SelectedMonths IsNot Nothing Then
                     Dim aryMonths As String() = Schedule.SelectedMonths.Split("|"c)
@@ -1563,7 +1563,7 @@ Partial Public Class TaskSettingsBatchView
         Else
             Return -1
         End If
-
+        Return -1
 
     End Function
 
