@@ -128,9 +128,9 @@ Partial Class TaskSettingsPage
 
             End Select
 
-            ' A new list is attached only when none existed; otherwise the edits went to
-            ' Triggers(0).
-            If _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            ' A new list is attached only when none existed or it was empty; otherwise the edits
+            ' went to Triggers(0).
+            If _taskSettings.ScheduleSettings.Triggers Is Nothing OrElse _taskSettings.ScheduleSettings.Triggers.Count = 0 Then
                 scheduler.Add(schedulerObject)
                 _taskSettings.ScheduleSettings.Triggers = scheduler
             End If
@@ -274,6 +274,7 @@ Partial Class TaskSettingsPage
         Else
             Return -1
         End If
+        Return -1
     End Function
 
     ''' <summary>
