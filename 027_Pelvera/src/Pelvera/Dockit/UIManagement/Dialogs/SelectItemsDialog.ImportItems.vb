@@ -389,7 +389,8 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                     successfulValidation = False
                     Me.Invoke(Function() MessageBox.Show(My.Resources.warningSelectDestinationText, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information))
                 End If
-            Catch
+            Catch ex As Exception
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.MODULE_NAME, NameOf(ValidateDestinationPath), ex.Message)
                 successfulValidation = False
             End Try
             Return successfulValidation
