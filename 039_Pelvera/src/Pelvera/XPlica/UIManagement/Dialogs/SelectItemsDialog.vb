@@ -887,6 +887,7 @@ Public Class SelectItemsDialog
 
             Dim strMessage As String = String.Empty
         Catch ex As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SelectItemsDialog", MethodBase.GetCurrentMethod.Name, ex.Message)
             isValid = False
         End Try
         Return isValid
