@@ -95,4 +95,41 @@ Public Class UpdaterDialogsTests
         Assert.True(task.UpdateRuleSettings.ApplyImportCondition)
     End Sub
 
+    <Fact>
+    Public Sub AFieldNameAddedAgainWithoutItsSpacesKeepsOneRowAndTakesTheNewType()
+        Dim task As New TaskSettings()
+        Using dialog As New BdcRecordLookup.FieldNameEditorDialog(task)
+            dialog.Show()
+            Application.DoEvents()
+            dialog.FieldNameTextBox.Text = " Region "
+            dialog.FieldTypeComboBox.SelectedIndex = 0
+            dialog.AddButton.PerformClick()
+            dialog.FieldNameTextBox.Text = "Region"
+            dialog.FieldTypeComboBox.SelectedIndex = 1
+            dialog.AddButton.PerformClick()
+            dialog.OKButton.PerformClick()
+            Dim field As FieldNameCollection = Assert.Single(task.FieldNameCollection)
+            Assert.Equal("Region", field.DisplayName)
+            Assert.Equal(dialog.FieldTypeComboBox.Items(1).ToString(), field.FieldType)
+        End Using
+    End Sub
+
+    ''' <summary>The rules' Define Field dialog: a name typed with spaces around it is added trimmed, and added again with another type it retypes that one field.</summary>
+    <Fact>
+    Public Sub AFieldNameTypedWithSpacesIsAddedOnceAndRetyped()
+        Dim task As New TaskSettings()
+        Using dialog As New AddFieldsDialog(task)
+            dialog.Show()
+            dialog.FieldNameTextBox.Text = " Region "
+            dialog.FieldTypeComboBox.Text = "Single Line Text"
+            dialog.AddButton.PerformClick()
+            dialog.FieldNameTextBox.Text = " Region "
+            dialog.FieldTypeComboBox.Text = "Number"
+            dialog.AddButton.PerformClick()
+            dialog.OKButton.PerformClick()
+        End Using
+        Dim field As FieldNameCollection = Assert.Single(task.FieldNameCollection)
+        Assert.Equal("Region|Number", field.DisplayName & "|" & field.FieldType)
+    End Sub
+
 End Class

@@ -334,7 +334,11 @@ Public Class ItemSelectionForm
             Me.ExpandRootNode(Me.SourceTreeView)
         End If
         If (Me.SourceTreeView.SelectedNode IsNot Nothing AndAlso (Not String.IsNullOrEmpty(node.FullPath) And Not String.IsNullOrEmpty(m_selectedListTitle))) Then
-            Me.FolderUrlTextBox.Text = node.FullPath.Replace(m_selectedListTitle, "")
+            If node.FullPath.StartsWith(m_selectedListTitle, StringComparison.Ordinal) Then
+                Me.FolderUrlTextBox.Text = node.FullPath.Substring(m_selectedListTitle.Length)
+            Else
+                Me.FolderUrlTextBox.Text = node.FullPath
+            End If
             If (Me.SourceTreeView.TopNode IsNot Nothing) Then
                 Me.UpToolStripButton.Enabled = Not Me.SourceTreeView.SelectedNode.Equals(Me.SourceTreeView.TopNode)
             End If
@@ -1224,13 +1228,14 @@ Public Class ItemSelectionForm
             Try
                 Dim message As String = ""
                 web = connector.ConnectObject(listUrl, message, Nothing)
+                Dim connectedList As ConnectedList = web.GetListById(listUrl)
                 s_connectedWeb = web
-                Return web.GetListById(listUrl)
+                Return connectedList
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("all_list_manager_ui_ssm", BaseTitle.RemoteListConnection, ex.Message)
                 Return Nothing
             Finally
-                If (web IsNot Nothing) Then
+                If (web IsNot Nothing AndAlso web IsNot s_connectedWeb) Then
                     web.Dispose()
                     web = Nothing
                 End If

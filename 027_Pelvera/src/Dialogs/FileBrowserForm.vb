@@ -76,16 +76,16 @@ Public Class FileBrowserForm
                 Case Strings2.cxy
                     ' The unit suffixes added when the list is filled are stripped so the numbers
                     ' can parse.
-                    firstText = firstText.Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
-                    secondText = secondText.Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
+                    firstText = If(firstText, "").Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
+                    secondText = If(secondText, "").Replace(Strings2.cxz, "").Replace(Strings2.cya, "")
                     Dim firstSize, secondSize As Double
                     If Double.TryParse(firstText, NumberStyles.Any, _
                                        CultureInfo.CurrentCulture, firstSize) And _
                         Double.TryParse(secondText, NumberStyles.Any, _
                                         CultureInfo.CurrentCulture, secondSize) Then
-                        ' CInt rounds the difference, so values closer than 0.5 compare equal: 2.3
-                        ' against 2.1 gives 0.
-                        result = CInt(firstSize - secondSize)
+                        ' The sign of the rounded difference, so values closer than 0.5 compare
+                        ' equal: 2.3 against 2.1 gives 0.
+                        result = Math.Sign(Math.Round(firstSize - secondSize))
                     Else
                         result = 0
                     End If
@@ -95,7 +95,7 @@ Public Class FileBrowserForm
                                        CultureInfo.CurrentCulture, firstNumber) And _
                         Double.TryParse(secondText, NumberStyles.Any, _
                                         CultureInfo.CurrentCulture, secondNumber) Then
-                        result = CInt(firstNumber - secondNumber)
+                        result = Math.Sign(Math.Round(firstNumber - secondNumber))
                     Else
                         ' Non-numeric text falls back to a culture-aware string comparison, where
                         ' Nothing sorts before any string.
@@ -609,12 +609,12 @@ Public Class FileBrowserForm
                         End If
                         ' Bytes to GiB by 1024³ = 1073741824. A 500107862016-byte drive gives
                         ' about 465.76 before formatting, plus the suffix ListItemComparer strips
-                        ' when sorting.
-                        item.SubItems.Add(Format(drive.TotalSize / 1073741824, Strings2.dby) & Strings2.cya)
+                        ' when sorting. A drive that is not ready shows Strings2.ctj instead.
+                        item.SubItems.Add(If(drive.IsReady, Format(drive.TotalSize / 1073741824, Strings2.dby) & Strings2.cya, Strings2.ctj))
                         If Err.Number <> 0 Then
                             item.SubItems.Add(Strings2.ctj)
                         End If
-                        item.SubItems.Add(Format(drive.AvailableFreeSpace / 1073741824, Strings2.dbz))
+                        item.SubItems.Add(If(drive.IsReady, Format(drive.AvailableFreeSpace / 1073741824, Strings2.dbz), Strings2.ctj))
                         If Err.Number <> 0 Then
                             item.SubItems.Add(Strings2.ctj)
                         End If

@@ -532,9 +532,8 @@ Public Class ImportForm
         Try
             alllDrives = DriveInfo.GetDrives()
             For Each allDrive As DriveInfo In alllDrives
-                ' TotalSize and AvailableFreeSpace throw IOException for a drive that is not
-                ' ready. The catch only logs it, so that drive keeps the tree node added above but
-                ' gets no list item.
+                ' A drive that is not ready shows UiText.cyk() instead of its sizes; any other
+                ' failure is only logged.
                 Try
 
                     Select Case allDrive.DriveType
@@ -581,15 +580,14 @@ Public Class ImportForm
                         ' 1024*1024*1024 is 1,073,741,824, which still fits in an Integer. For
                         ' example, 256,060,514,304 bytes divided by that is about 238.47 before
                         ' formatting with UiText.dht().
-                        lvitem.SubItems.Add(Format(allDrive.TotalSize / (1024 * 1024 * 1024), UiText.dht()) & UiText.ddw())
+                        lvitem.SubItems.Add(If(allDrive.IsReady, Format(allDrive.TotalSize / (1024 * 1024 * 1024), UiText.dht()) & UiText.ddw(), UiText.cyk()))
                         If Err.Number <> 0 Then lvitem.SubItems.Add(UiText.cyk())
-                        lvitem.SubItems.Add(Format(allDrive.AvailableFreeSpace / (1024 * 1024 * 1024), UiText.dhu()))
+                        lvitem.SubItems.Add(If(allDrive.IsReady, Format(allDrive.AvailableFreeSpace / (1024 * 1024 * 1024), UiText.dhu()), UiText.cyk()))
                         If Err.Number <> 0 Then lvitem.SubItems.Add(UiText.cyk())
                         SourceListView.Items.Add(lvitem)
                     End If
 
                 Catch ex As Exception
-                    'catch the error when floppy without disk
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.dew(), UiText.dhv(), ex.Message)
                 End Try
             Next
@@ -1733,17 +1731,17 @@ Public Class ImportForm
                 Case UiText.ddu()
                     ' The unit suffixes UiText.ddv() and UiText.ddw() that the loaders append are
                     ' removed before parsing.
-                    txt_x = txt_x.Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
-                    txt_y = txt_y.Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
+                    txt_x = If(txt_x, "").Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
+                    txt_y = If(txt_y, "").Replace(UiText.ddv(), "").Replace(UiText.ddw(), "")
                     Dim dbl_x As Double
                     Dim dbl_y As Double
                     ' And evaluates both TryParse calls every time; the numeric path is taken only
                     ' when both succeed.
                     If Double.TryParse(txt_x, NumberStyles.Any, CultureInfo.CurrentCulture, dbl_x) And Double.TryParse(txt_y, NumberStyles.Any, CultureInfo.CurrentCulture, dbl_y) Then
-                        ' The difference is rounded to an Integer. 2.5 against 1 gives CInt(1.5) =
-                        ' 2, but 1.2 against 1.4 gives CInt(-0.2) = 0, so values less than half a
+                        ' The sign of the rounded difference. 2.5 against 1 gives Round(1.5) = 2,
+                        ' but 1.2 against 1.4 gives Round(-0.2) = 0, so values less than half a
                         ' unit apart compare as equal.
-                        result = CInt(dbl_x - dbl_y)
+                        result = Math.Sign(Math.Round(dbl_x - dbl_y))
                     Else
                         result = 0
                     End If
@@ -1751,7 +1749,7 @@ Public Class ImportForm
                     Dim d1 As Double
                     Dim d2 As Double
                     If Double.TryParse(txt_x, NumberStyles.Any, CultureInfo.CurrentCulture, d1) And Double.TryParse(txt_y, NumberStyles.Any, CultureInfo.CurrentCulture, d2) Then
-                        result = CInt(d1 - d2)
+                        result = Math.Sign(Math.Round(d1 - d2))
                     Else
                         ' If either side is not numeric, the culture-sensitive String.Compare is
                         ' used.

@@ -122,7 +122,12 @@ Partial Public Class TaskSettingsBatchView
 
         ' To make disable RunLater/Schedule if it is new batch subtask.
 
+        Dim selectedCategoryName As String = Nothing
+        If cbColor.SelectedItem IsNot Nothing Then
+            selectedCategoryName = DirectCast(cbColor.SelectedItem, ColorInfo).Name
+        End If
         DeserializeActiveGroups()
+        SetCategoryColor(selectedCategoryName)
 
         ' The full load runs once per view instance. Later calls only rebuild the category list
         ' and refresh Run As, so values the user has typed are not reset when navigating back.
@@ -357,7 +362,7 @@ Partial Public Class TaskSettingsBatchView
         If optCreateSchedule.Checked Then
             _originalTaskName = txtExportTaskName.Text.Trim
             If Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) AndAlso _
-                _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) Then
+                _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim, False) Then
                 If txtExportTaskName.ReadOnly Then
                     MessageBox.Show(ErrorCaption38 & txtExportTaskName.Text.Trim & ErrorCaption39, _
                                         caption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -388,7 +393,7 @@ Partial Public Class TaskSettingsBatchView
 
             If ((txtRunAs.Text.Trim <> _userName) Or _
               (_taskSettings.ScheduleSettings.UserName <> _userName) Or _
-              (String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password))) AndAlso String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
+              (String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password))) Then
 
                 ' The dialog edits _taskSettings.ScheduleSettings directly. OK saves the page
                 ' through Update and returns at once, so the batch-subtask step below is not run
@@ -1498,8 +1503,8 @@ Partial Public Class TaskSettingsBatchView
         End Select
 
         ' When a first trigger already exists, it was edited in place above. A new list is
-        ' therefore assigned only when the settings had no trigger list at all.
-        If _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+        ' therefore assigned only when the settings had no trigger list or an empty one.
+        If _taskSettings.ScheduleSettings.Triggers Is Nothing OrElse _taskSettings.ScheduleSettings.Triggers.Count = 0 Then
             triggers.Add(Schedule)
             _taskSettings.ScheduleSettings.Triggers = triggers
         End If
@@ -1535,7 +1540,7 @@ Partial Public Class TaskSettingsBatchView
         If cmbScheduledTask.Text = "Monthly" And optDay.Checked Then
             Dim isValid As Boolean = True
 
-            If (_taskSettings.ScheduleSettings.Triggers IsNot Nothing) Then
+            If (_taskSettings.ScheduleSettings.Triggers IsNot Nothing) AndAlso _taskSettings.ScheduleSettings.Triggers.Count > 0 Then
                 Dim Schedule As Object = _taskSettings.ScheduleSettings.Triggers(0)
                 If Schedule.SelectedMonths IsNot Nothing Then
                     Dim aryMonths As String() = Schedule.SelectedMonths.Split("|"c)
@@ -1558,7 +1563,7 @@ Partial Public Class TaskSettingsBatchView
         Else
             Return -1
         End If
-
+        Return -1
 
     End Function
 

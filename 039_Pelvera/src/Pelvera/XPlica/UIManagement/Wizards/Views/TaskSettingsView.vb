@@ -72,9 +72,14 @@ Public Class TaskSettingsView
             End If
         End If
 
-        ' This rebuilds the category list on every call. The selection is restored from the
-        ' settings only on the first load below.
+        ' This rebuilds the category list on every call, keeping its selection. The selection is
+        ' taken from the settings on the first load below.
+        Dim selectedCategoryName As String = Nothing
+        If cbColor.SelectedItem IsNot Nothing Then
+            selectedCategoryName = DirectCast(cbColor.SelectedItem, ColorInfo).Name
+        End If
         DeserializeActiveGroups()
+        SetCategoryColor(selectedCategoryName)
         ' The one-time setup below runs only on the first UpdateView. Later loads, for example
         ' after Back, keep what the user has already entered.
         If Not _isPartialLoad Then
@@ -251,7 +256,7 @@ Public Class TaskSettingsView
             End If
         End If
         If optCreateSchedule.Checked Then
-            If (Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim)) AndAlso _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim) Then
+            If (Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim)) AndAlso _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim, False) Then
                 If txtExportTaskName.ReadOnly Then
                     MessageBox.Show(ErrorMessages.ScheduleTaskNot & txtExportTaskName.Text.Trim & ErrorMessages.ScheduleTaskNotReoccur, title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
@@ -274,10 +279,11 @@ Public Class TaskSettingsView
                 MessageBox.Show(ErrorMessages.InvalidDate, title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
-            ' The password dialog opens only when no schedule password is stored. After OK it
+            ' The password dialog opens when the run-as account changed or no schedule password is
+            ' stored. After OK it
             ' saves through Update and returns, and Update applies the same in-progress reset that
             ' appears below.
-            If (txtRunAs.Text.Trim <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password)) AndAlso String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
+            If txtRunAs.Text.Trim <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
                 Dim f As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
                 If f.ShowDialog(CType(Me.FindForm(), IWin32Window)) <> DialogResult.OK Then
                     Return False
@@ -1233,8 +1239,8 @@ Public Class TaskSettingsView
                     Exit Select
             End Select
             ' An existing trigger list already holds the trigger edited above, so a new list is
-            ' attached only when none existed.
-            If _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            ' attached only when none existed or it was empty.
+            If _taskSettings.ScheduleSettings.Triggers Is Nothing OrElse _taskSettings.ScheduleSettings.Triggers.Count = 0 Then
                 triggerList.Add(trigger)
                 _taskSettings.ScheduleSettings.Triggers = triggerList
             End If
@@ -1256,14 +1262,13 @@ Public Class TaskSettingsView
 
     ''' <summary>
     ''' This returns -1 unless Monthly by day is chosen, 1 when the day exists in at least one
-    ''' selected month and 0 otherwise. With no triggers stored, it reaches Return 0 and the caller
-    ''' reports an invalid date.
+    ''' selected month and 0 otherwise. With no triggers stored, it returns -1.
     ''' </summary>
     Private Function ValidateMonthlySettings() As Integer
         If cmbScheduledTask.Text = LocalText.IMonthlyRunSchedule And optDay.Checked Then
             Dim b As Boolean = True
             Dim daylist() As String
-            If Not _taskSettings.ScheduleSettings.Triggers Is Nothing Then
+            If Not _taskSettings.ScheduleSettings.Triggers Is Nothing AndAlso _taskSettings.ScheduleSettings.Triggers.Count > 0 Then
                 Dim t As Object = _taskSettings.ScheduleSettings.Triggers(0)
                 If Not t.SelectedMonths Is Nothing Then
                     daylist = t.SelectedMonths.Split(New Char() {"|"c})
@@ -1286,7 +1291,7 @@ Public Class TaskSettingsView
         Else
             Return -1
         End If
-        Return 0
+        Return -1
     End Function
 
     ''' <summary>
