@@ -99,7 +99,7 @@ Namespace ActivityExport
                         ' runs.
                         If DomainGridView.Rows.Count = 0 AndAlso isAddingTemplate = False Then
                             MessageBox.Show(TaskWizard.UiText.gny() + Template + TaskWizard.UiText.gnz(), TaskWizard.UiText.cmu(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            TemplateTreeView.SelectedNode = TemplateTreeView.Nodes(1).Nodes.Find(Template, False)(0)
+                            TemplateTreeView.SelectedNode = FindChildNodeByText(TemplateTreeView.Nodes(1), Template)
                             Return
                         End If
                         ' The two flags pick the mapping kind: (False, True) for domains, (True,
@@ -118,7 +118,7 @@ Namespace ActivityExport
                     Case 2
                         If UserGridView.Rows.Count = 0 AndAlso isAddingTemplate = False Then
                             MessageBox.Show(TaskWizard.UiText.goa() + Template + TaskWizard.UiText.gnz(), TaskWizard.UiText.gkl(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            TemplateTreeView.SelectedNode = TemplateTreeView.Nodes(2).Nodes.Find(Template, False)(0)
+                            TemplateTreeView.SelectedNode = FindChildNodeByText(TemplateTreeView.Nodes(2), Template)
                             Return
                         End If
                         permissionsMappingSettings = Pelvera.DocKIT.Controls.PermissionsMappingSettings.GetPermissionsMappingSettings(Template, True, False)
@@ -131,7 +131,7 @@ Namespace ActivityExport
                     Case 3
                         If permissionsGridview.Rows.Count = 0 AndAlso isAddingTemplate = False Then
                             MessageBox.Show(TaskWizard.UiText.gob() + Template + TaskWizard.UiText.gnz(), TaskWizard.UiText.cmw(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            TemplateTreeView.SelectedNode = TemplateTreeView.Nodes(3).Nodes.Find(Template, False)(0)
+                            TemplateTreeView.SelectedNode = FindChildNodeByText(TemplateTreeView.Nodes(3), Template)
                             Return
                         End If
                         permissionsMappingSettings = Pelvera.DocKIT.Controls.PermissionsMappingSettings.GetPermissionsMappingSettings(Template, False, False)
@@ -147,7 +147,7 @@ Namespace ActivityExport
                     Case 4
                         If CharacterMappingControl1.GetMappingTable().Rows.Count = 0 AndAlso isAddingTemplate = False Then
                             MessageBox.Show(TaskWizard.UiText.goc() + Template + TaskWizard.UiText.gnz(), TaskWizard.UiText.god(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            TemplateTreeView.SelectedNode = TemplateTreeView.Nodes(4).Nodes.Find(Template, False)(0)
+                            TemplateTreeView.SelectedNode = FindChildNodeByText(TemplateTreeView.Nodes(4), Template)
                             Return
                         End If
                         ' A new category is registered first. If that fails, the method returns
@@ -184,6 +184,13 @@ Namespace ActivityExport
             Finally
             End Try
         End Sub
+
+        Private Function FindChildNodeByText(ByVal parent As TreeNode, ByVal text As String) As TreeNode
+            For Each node As TreeNode In parent.Nodes
+                If String.Equals(node.Text.Trim(), text) Then Return node
+            Next
+            Return Nothing
+        End Function
 #End Region
 
 #Region "Delete Selected Template Category"
@@ -249,6 +256,7 @@ Namespace ActivityExport
                 settingsFolders.AddRange(dirColl)
             End If
 
+            processedItemCount = 0
             If Not filecollmapping Is Nothing Then
                 totalItemCount = filecollmapping.Length
             End If
@@ -278,7 +286,7 @@ Namespace ActivityExport
                         dirNode.ImageIndex = 15
                         dirNode.SelectedImageIndex = 15
                         dirNode.Tag = dirName.Replace(TaskWizard.UiText.cup(), "")
-                        totalItemCount += 1
+                        processedItemCount += 1
                         ' The cms() folder already has its report link from above, so it gets no
                         ' second link and no tree node. It still counts in totalItemCount.
                         If Not String.Equals(fi.Name, TaskWizard.UiText.cms(), StringComparison.InvariantCultureIgnoreCase) Then
@@ -292,10 +300,10 @@ Namespace ActivityExport
                                 ' is written either way.
                                 TemplateTreeView.Invoke((New NodeAddDelegate(AddressOf settingsGroup.Nodes.Add)), dirNode)
                             End If
-                            ' totalItemCount is raised before each progress call, so the division
+                            ' totalItemCount already counts every item before the loops, so the division
                             ' never sees zero here. / yields a Double and CInt rounds half to
                             ' even: 5 of 20 gives 25, and 1 of 8 gives 12.5, which becomes 12.
-                            ' processedItemCount is not changed in this method.
+                            ' processedItemCount rises by one for each item.
                             processStatusUpdater.OnProcessStatusUpdate(TaskWizard.UiText.gnn(), CInt(processedItemCount / totalItemCount * 100))
                         End If
                     Next
@@ -320,7 +328,7 @@ Namespace ActivityExport
                             dirNode.ImageIndex = 10
                             dirNode.SelectedImageIndex = 10
                             dirNode.Tag = dirName.Replace(TaskWizard.UiText.cup(), "")
-                            totalItemCount += 1
+                            processedItemCount += 1
                             If LoadOnly = True Then
                                 AppendMappingLink(dirName, GroupId.DomainMapping, False, True)
                             Else
@@ -354,7 +362,7 @@ Namespace ActivityExport
                             dirNode.ImageIndex = 10
                             dirNode.SelectedImageIndex = 10
                             dirNode.Tag = dirName.Replace(TaskWizard.UiText.cup(), "")
-                            totalItemCount += 1
+                            processedItemCount += 1
                             userMappingNames.Add(dirName)
                             If LoadOnly = True Then
                                 AppendMappingLink(dirName, GroupId.UserMapping, False, True)
@@ -386,7 +394,7 @@ Namespace ActivityExport
                             dirNode.ImageIndex = 10
                             dirNode.SelectedImageIndex = 10
                             dirNode.Tag = dirName.Replace(TaskWizard.UiText.cup(), "")
-                            totalItemCount += 1
+                            processedItemCount += 1
                             If LoadOnly = True Then
                                 AppendMappingLink(dirName, GroupId.PermissionMapping, False, True)
                             Else
@@ -416,7 +424,7 @@ Namespace ActivityExport
                             renameNode.ImageIndex = 10
                             renameNode.SelectedImageIndex = 10
                             renameNode.Tag = renamingName.Replace(TaskWizard.UiText.cup(), "")
-                            totalItemCount += 1
+                            processedItemCount += 1
                             If LoadOnly = True Then
                                 AppendMappingLink(renamingName, GroupId.RenamingMapping, False, True)
                             Else
