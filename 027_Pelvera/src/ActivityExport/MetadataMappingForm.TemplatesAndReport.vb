@@ -33,8 +33,8 @@ Partial Public Class MetadataMappingForm
                     destinationPath = String.Concat(CredentialLookup.GetMappingsFolder(), UiText.TemplateFolderPrefix(), TemplateTreeView.SelectedNode.Text.Trim())
                     actualDestinationPath = String.Concat(CredentialLookup.GetMappingsFolder(), UiText.TemplateFolderPrefix(), mappingDeletionForm.DestinationName)
                     folderSettingsCollection = MappingSettings.GetMappingSettings(TemplateName)
-                    ' If the source folder is missing, nothing is copied, but a tree node for the
-                    ' new name is still added below.
+                    ' If the source folder is missing, nothing is copied and no tree node is
+                    ' added.
                     If Directory.Exists(destinationPath) Then
                         If Not Directory.Exists(actualDestinationPath) Then
                             Directory.CreateDirectory(actualDestinationPath)
@@ -62,6 +62,8 @@ Partial Public Class MetadataMappingForm
                         folderSettingsCollection = MappingSettings.GetMappingSettings(TemplateName)
                         folderSettingsCollection.SetMappingSetting(mappingDeletionForm.DestinationName)
                         folderSettingsCollection.WriteMappingSettings()
+                    Else
+                        Exit Sub
                     End If
                 ElseIf TemplateTreeView.SelectedNode.Parent.Index = 1 Then
 
@@ -91,7 +93,8 @@ Partial Public Class MetadataMappingForm
                                 ' When the destination group already exists, nothing is added or
                                 ' written.
                                 If characterSettings.GetCharcterGroups().Contains(mappingDeletionForm.DestinationName) Then
-                                    Exit For
+                                    MessageBox.Show(UiText.DestinationExistsMessage(), UiText.ErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    Exit Sub
                                 End If
                                 characterSettings.Add(mappingDeletionForm.DestinationName)
                                 Dim charcters As DataRow() = characterSettings.GetCharacters(TemplateTreeView.SelectedNode.Text.Trim())
@@ -119,10 +122,11 @@ Partial Public Class MetadataMappingForm
                         Try
 
                             fileOrg = New FileInfo(sourcePath)
-                            ' Copy failures are swallowed, and the settings entry below is still
-                            ' written.
+                            ' Copy failures are passed to the outer handler, so no settings entry
+                            ' is written.
                             File.Copy(fileOrg.FullName, targetPath, True)
                         Catch ex As Exception
+                            Throw
                         Finally
                             fileOrg = Nothing
                         End Try
@@ -485,7 +489,7 @@ Partial Public Class MetadataMappingForm
 
         If e.KeyChar = Convert.ToChar(Keys.Enter) Then
             EditSelectedMapping()
-        ElseIf e.KeyChar = Convert.ToChar(Keys.Enter) Then
+        ElseIf e.KeyChar = Convert.ToChar(Keys.Back) Then
             RemoveSelectedMapping()
 
         End If
