@@ -92,6 +92,7 @@ Partial Public Class MetadataMappingForm
                     PresentObject.Close()
                     IsDialogCancelled = True
                 End If
+                PresentObject.Dispose()
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.gev(), UiText.gmc(), ex.Message)
