@@ -418,7 +418,7 @@ Partial Public Class MetadataMappingForm
             approverCommentItem = ItemsToMapListView.Items(15)
             ApprovalStatusImportOption = approverCommentItem.SubItems(1).Text
             ApprovalStatusColumn = approverCommentItem.SubItems(2).Text
-            ApprovalStatusComment = fileNameItem.SubItems(3).Text
+            ApprovalStatusComment = approverCommentItem.SubItems(3).Text
             Select Case lastNameImportOption
                 Case UiText.ValueOptionText()
                     ' The display wording of the status is swapped for its key text, compared
