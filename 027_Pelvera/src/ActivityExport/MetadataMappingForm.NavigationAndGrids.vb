@@ -97,7 +97,7 @@ Partial Public Class MetadataMappingForm
                     MetadataSettingsHolder.MetadataSettings.FolderCreatedByOptions = SystemUserUpdateOptions.DoNotUpdate
             End Select
 
-            MetadataSettingsHolder.MetadataSettings.AlternateFolderCreatedByType = CType(Integer.Parse(CStr(lstVw.SubItems(3).Tag)), AlternatevlaueType)
+            MetadataSettingsHolder.MetadataSettings.AlternateFolderCreatedByType = CType(Type, AlternatevlaueType)
             MetadataSettingsHolder.MetadataSettings.AlternateFolderCreatedBy = value
 
         Catch ex As Exception
@@ -205,7 +205,7 @@ Partial Public Class MetadataMappingForm
             lstVwItemComment = ItemsToMapListView.Items(7)
             lstVwCommentOption = lstVwItemComment.SubItems(1).Text
             lstVwComment = lstVwItemComment.SubItems(2).Text
-            value = lstVwItemStatus.SubItems(3).Text
+            value = lstVwItemComment.SubItems(3).Text
             Select Case lstVwState
                 Case UiText.dnm()
                     ' The status cell's text must match a ContentApprovalStatusOptions member name
