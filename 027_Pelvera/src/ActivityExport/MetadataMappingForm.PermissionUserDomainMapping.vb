@@ -112,7 +112,7 @@ Partial Public Class MetadataMappingForm
             ' so each source has one row and a repeat asks to replace the target.
             Dim existingRow As DataRow = Me.permissionMappingTable.Rows.Find(sourceuser)
             If existingRow IsNot Nothing Then
-                Dim oldtarget As String = UiText.TheTargetPermissionForTheSourcePermission() & targetuser & UiText.IsAlreadyMapped()
+                Dim oldtarget As String = UiText.TheTargetPermissionForTheSourcePermission() & existingRow(1).ToString() & UiText.IsAlreadyMapped()
                 Dim ersult = MessageBox.Show(oldtarget, UiText.Confirm(), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
                 If ersult = Windows.Forms.DialogResult.Yes Then
                     existingRow(1) = targetuser
@@ -232,9 +232,9 @@ Partial Public Class MetadataMappingForm
                     targetList.Groups(5).Items.Add(newItem)
                 End If
             Next
-            ' Visibility follows the user count alone. An import with groups but no users leaves
-            ' the list hidden and the load panel shown.
-            targetList.Visible = importForm.UsersList.Count > 0
+            ' Visibility follows the item count, so an import with groups but no users still
+            ' shows the list.
+            targetList.Visible = targetList.Items.Count > 0
             If isSource Then
                 Me.pnlLoadSource.Visible = Not targetList.Visible
             Else
@@ -605,6 +605,7 @@ Partial Public Class MetadataMappingForm
             If Not result Then Me.LoadProfiles()
             itemstoRemove = Nothing
         End Try
+        Return result
     End Function
 
     Private Sub ClearProfileList()
