@@ -58,8 +58,9 @@ Namespace ActivityExport
                 Case UiText.LoadDestinationUsers()
                     statusUpdater.MarqueeStyle = True
                     Try
-                        Dim rootEntry As New DirectoryEntry() With {.Path = UiText.ADSIObjectPath()}
+                        Using rootEntry As New DirectoryEntry() With {.Path = UiText.ADSIObjectPath()}
                         For Each child As DirectoryEntry In rootEntry.Children
+                        Using child
                             ' The compare is case-sensitive, and only children of that schema
                             ' class are added.
                             If String.Compare(child.SchemaClassName, UiText.ComputerSchemaName(), False) = 0 Then
@@ -68,7 +69,9 @@ Namespace ActivityExport
                                 DomainUserObjects.Add(child.Name)
                                 statusUpdater.OnProcessStatusUpdate(UiText.DomainComputerNamesLoaded(), 100)
                             End If
+                        End Using
                         Next
+                        End Using
                     Catch ex As ApplicationException
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.NoDomainUserFound(), UiText.ErrorCode(), ex.Message)
                     Catch ex As Exception
@@ -247,9 +250,9 @@ Namespace ActivityExport
                             For Each mp As MappingPermissions In CurrentPermissionsMapping.PermissionsMapping.PermissionsList
                                 UpsertPermissionRow(mp.Source, mp.Destination)
                             Next
-                            IsLoading = False
-                            chkMapDependents.Checked = CurrentPermissionsMapping.IsMapDependents()
                             IsLoading = True
+                            chkMapDependents.Checked = CurrentPermissionsMapping.IsMapDependents()
+                            IsLoading = False
                         Case 4
                             ShowWizardPage(5)
                             ' A fresh converter is created on every selection, so nothing from the
