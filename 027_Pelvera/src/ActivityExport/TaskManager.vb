@@ -28,8 +28,9 @@ Public Class TaskManager
     ''' <remarks></remarks>
     Public Function CopyTask(ByVal sourceTaskName As String, ByVal destinationTaskName As String, ByVal userName As String, ByVal password As String) As Boolean
 
-        ' The result is True on every path, including a missing source task and a logged
-        ' exception, so it does not report whether the copy happened.
+        ' The result is True only when the source task exists and saving and copying finish
+        ' without an exception.
+        Dim isCopied As Boolean = False
         Dim destinationPath As String = ""
         Dim sourcePath As String = ""
         Dim siteLocation As String = ""
@@ -122,6 +123,7 @@ Public Class TaskManager
                     Next files
 
                 End If
+                isCopied = True
 
             End If
 
@@ -143,7 +145,7 @@ Public Class TaskManager
             End If
         End Try
 
-        Return True
+        Return isCopied
 
     End Function
 
@@ -173,8 +175,8 @@ Public Class TaskManager
 
                     isTemplateFound = False
                     Try
-                        ' siteLocation is Nothing for the first folder; after that it holds the
-                        ' item URL read from the previous task.
+                        ' siteLocation is reset to Nothing for every folder.
+                        siteLocation = Nothing
                         taskSource = New ContentSource(taskName, siteLocation)
                         siteLocation = taskSource.GetItemUrl
                         ' A task counts as using the template if either its source lookup or its
@@ -400,8 +402,9 @@ Public Class TaskManager
             If System.IO.Directory.Exists(CredentialLookup.ManagementFolderLocation) Then
                 For Each folder As String In System.IO.Directory.GetDirectories(CredentialLookup.ManagementFolderLocation)
                     taskName = folder.Substring(folder.LastIndexOf(UiText.PathSeparator) + 1)
-                    ' taskSiteLocation is not reset here, so each task after the first is opened
-                    ' with the item URL read from the previous one.
+                    ' taskSiteLocation is reset here, so each task is opened without the item URL
+                    ' read from the previous one.
+                    taskSiteLocation = Nothing
                     isTemplateFound = False
                     Try
                         taskSource = New ContentSource(taskName, taskSiteLocation)
