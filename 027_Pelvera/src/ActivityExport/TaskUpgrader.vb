@@ -211,7 +211,7 @@ Namespace ActivityExport
                 If Not sourcetasksettings.AdvancedFilter.RadionSelectAll And sourcetasksettings.AdvancedFilter.FilterByName And Not sourcetasksettings.AdvancedFilter.FilterByDate And Not sourcetasksettings.AdvancedFilter.FilterByType Then
                     taskstatus = LoggingMessages.TaskSettingsFilterByName
                 End If
-                If Not sourcetasksettings.AdvancedFilter.RadionSelectAll And Not sourcetasksettings.AdvancedFilter.FilterByName And Not sourcetasksettings.AdvancedFilter.FilterByDate And Not sourcetasksettings.AdvancedFilter.FilterByType Then
+                If Not sourcetasksettings.AdvancedFilter.RadionSelectAll And Not sourcetasksettings.AdvancedFilter.FilterByName And sourcetasksettings.AdvancedFilter.FilterByDate And Not sourcetasksettings.AdvancedFilter.FilterByType Then
                     taskstatus = LoggingMessages.TaskSettingsFilterByDate
                 End If
                 If Not sourcetasksettings.AdvancedFilter.RadionSelectAll And sourcetasksettings.AdvancedFilter.FilterByName And sourcetasksettings.AdvancedFilter.FilterByDate And Not sourcetasksettings.AdvancedFilter.FilterByType Then
