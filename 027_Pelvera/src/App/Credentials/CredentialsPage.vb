@@ -84,7 +84,7 @@ Partial Friend Class CredentialsPage
 
         ' Only an empty user name in assign mode fails; the password may be empty.
         If rdAssignPermLevel.Checked AndAlso _
-           ProfileComboBox.Text = String.Empty Then
+           Trim(ProfileComboBox.Text) = String.Empty Then
             ShowValidationError(ProfileComboBox, App.Wizard.Strings2.csd())
             If ProfileComboBox.CanFocus Then
                 ProfileComboBox.Focus()
@@ -130,8 +130,9 @@ Partial Friend Class CredentialsPage
 
     Private Sub ManageButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ManageButton.Click
 
-        Dim objAddUser As New Dialogs.ManageProfilesDialog
-        objAddUser.ShowDialog(Me)
+        Using objAddUser As New Dialogs.ManageProfilesDialog
+            objAddUser.ShowDialog(Me)
+        End Using
         ' The dialog may add or remove profiles, so the list is reloaded after it closes.
         LoadUserNames()
         SetModified(True)
