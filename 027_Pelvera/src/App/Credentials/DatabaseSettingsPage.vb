@@ -210,8 +210,14 @@ Partial Friend Class DatabaseSettingsPage
 
             Me.connection = __ncc4788e0565f8959b622c539.DatabaseConnection.__nf0aee4889e3db025d72c081c(Me.importSource, Me.ChosenCredentials)
 
-            ' If this throws, connection still holds the new object.
-            connection.__n68aed4600cc9c8d162cf71fc()
+            ' If this throws, the new connection is released and cleared.
+            Try
+                connection.__n68aed4600cc9c8d162cf71fc()
+            Catch
+                Me.connection.Dispose()
+                Me.connection = Nothing
+                Throw
+            End Try
 
 
             __n7bd23336528e190ce2b46b27(True)
@@ -269,9 +275,11 @@ Partial Friend Class DatabaseSettingsPage
 
     Private Sub ManageButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageButton.Click
 
-        Dim dialog As New ManageProfilesDialog()
+        Using dialog As New ManageProfilesDialog()
 
-        dialog.ShowDialog(Me)
+            dialog.ShowDialog(Me)
+
+        End Using
 
         ' Reloads whatever the dialog returned, since profiles may have changed.
         Me.LoadProfiles()
