@@ -49,7 +49,7 @@ Partial Friend Class DocumentStatusPanel
         Me.ApprovedRadio.Size = New System.Drawing.Size(135, 17)
         Me.ApprovedRadio.TabIndex = 21
         Me.ApprovedRadio.TabStop = True
-        Me.ApprovedRadio.Text = "Set Document To Draft"
+        Me.ApprovedRadio.Text = "Set Document To Final"
         Me.ApprovedRadio.UseVisualStyleBackColor = True
         '
         'ObsoleteRadio
@@ -70,7 +70,7 @@ Partial Friend Class DocumentStatusPanel
         Me.DraftRadio.Name = "DraftRadio"
         Me.DraftRadio.Size = New System.Drawing.Size(143, 17)
         Me.DraftRadio.TabIndex = 20
-        Me.DraftRadio.Text = "Set Document To Final"
+        Me.DraftRadio.Text = "Set Document To Draft"
         Me.DraftRadio.UseVisualStyleBackColor = True
         '
         'StatusLabel
