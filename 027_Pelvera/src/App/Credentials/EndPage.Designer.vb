@@ -61,7 +61,7 @@ Namespace App.Credentials
         Me.btnStart.Name = "btnStart"
         Me.btnStart.Size = New System.Drawing.Size(111, 23)
         Me.btnStart.TabIndex = 3
-        Me.btnStart.Text = "View Details..."
+        Me.btnStart.Text = "Start"
         Me.btnStart.UseVisualStyleBackColor = True
         '
         'pnlResult
