@@ -16,6 +16,7 @@ Partial Public Class EndPage
         dialog.Text = App.Wizard.Strings2.elc()
         dialog.HelpTopic = App.Wizard.Strings2.eld()
         dialog.ShowDialog(Me)
+        dialog.Dispose()
         dialog = Nothing
     End Sub
 
@@ -77,6 +78,7 @@ Partial Public Class EndPage
                 End If
             End If
         End If
+        progressDialog.Dispose()
     End Sub
 
     Private Sub btnViewDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnViewDetails.Click
