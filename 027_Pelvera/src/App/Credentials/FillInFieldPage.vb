@@ -85,10 +85,11 @@ Friend Class FillInFieldPage
                     OptionPanel.Visible = True
                     If currentFillinFiels.DefaultSource.CSVFileName = currentFillinFiels.ffName.CSVFileName Then
                         UseDefaultCheck.Checked = True
+                        SourcePathBox.ForeColor = Color.Gray
                     Else
                         UseDefaultCheck.Checked = False
+                        SourcePathBox.ForeColor = Color.Black
                     End If
-                    SourcePathBox.ForeColor = Color.Gray
                     SourcePathBox.Text = currentFillinFiels.ffName.CSVFileName
                 ElseIf Not (currentFillinFiels.ffName.CSVFileName = "") And currentFillinFiels.IsBoundToList And Not (CType(currentFillinFiels, ApplicationHost.DocumentWithMacro).MacroName = "") Then
                     If currentFillinFiels.DefaultSource.CSVFileName = currentFillinFiels.ffName.CSVFileName Then
@@ -305,16 +306,14 @@ Friend Class FillInFieldPage
             Try
                 LoadTask.SetStatus(Strings2.LoadingData)
                 LoadTask.ShowProgress(True)
-                isTestConnection = currentFillinFiels.LoadData(SourcePathBox.Text.ToLower(), ValueBox.Text.ToString())
                 _fillInDBColNames.Clear()
+                isTestConnection = currentFillinFiels.LoadData(SourcePathBox.Text.ToLower(), ValueBox.Text.ToString())
                 If isTestConnection Then
                     For Each column In currentFillinFiels.GetData().Columns
                         _fillInDBColNames.Add(column.ColumnName)
                     Next
                 End If
-                EditTemplateButton.Enabled = isTestConnection
-                SourceRowPanel.Enabled = isTestConnection
-                ClearButton.Enabled = True
+                Me.Invoke(New MethodInvoker(AddressOf ApplyLoadResult))
             Catch ex As Exception
                 isTestConnection = False
                 ' ShowFieldError touches controls and opens a message box, so it is marshalled to
@@ -324,6 +323,12 @@ Friend Class FillInFieldPage
                 LoadTask.ShowProgress(False)
             End Try
         End If
+    End Sub
+
+    Private Sub ApplyLoadResult()
+        EditTemplateButton.Enabled = isTestConnection
+        SourceRowPanel.Enabled = isTestConnection
+        ClearButton.Enabled = True
     End Sub
 
 #End Region
@@ -653,6 +658,7 @@ Friend Class FillInFieldPage
         dialog.KeyId = _keyID
         dialog.Data = currentFillinFiels
         dialog.ShowDialog()
+        dialog.Dispose()
         dialog = Nothing
         Me.FindForm().Refresh()
     End Sub
@@ -681,6 +687,7 @@ Friend Class FillInFieldPage
     Private Sub DesignButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DesignButton.Click
         Dim dialog As Dialogs.DetailsDialog = New Dialogs.DetailsDialog(currentFillinFiels)
         dialog.ShowDialog()
+        dialog.Dispose()
     End Sub
 
     ''' <summary>
