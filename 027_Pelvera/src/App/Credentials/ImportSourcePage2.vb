@@ -54,7 +54,7 @@ Namespace App.Credentials
             If currentWizard.JobOptions.P_CreateTaskHistory Then
                 ConfirmCheckBox.Checked = True
             Else
-                ConfirmCheckBox.Checked = True
+                ConfirmCheckBox.Checked = False
             End If
             P_IsPageModified = True
         End Sub
@@ -121,6 +121,7 @@ Namespace App.Credentials
             lIPJobFieldsInformation = New Dialogs.TaskEditorDialog(pvcJobFolder.P_ToolkitSettings.TaskType, tasksFolder, currentWizard, lFieldsText, True)
 
             lIPJobFieldsInformation.ShowDialog()
+            lIPJobFieldsInformation.Dispose()
             P_IsPageModified = True
         End Sub
 
@@ -139,6 +140,7 @@ Namespace App.Credentials
             lIPJobFieldsInformation = New Dialogs.TaskEditorDialog(pvcJobFolder.P_ToolkitSettings.TaskType, tasksFolder, currentWizard, lFieldsText, False)
 
             lIPJobFieldsInformation.ShowDialog()
+            lIPJobFieldsInformation.Dispose()
             P_IsPageModified = True
         End Sub
 
@@ -362,7 +364,7 @@ Namespace App.Credentials
                                     lDetailRows = Nothing
                                     lDetailRow = Nothing
                                     If Not lTaskDetailsDataTable Is Nothing And lTaskDetailsDataTable.Rows.Count > 0 Then
-                                        lDetailRows = lTaskDetailsDataTable.Select(Strings2.TaskNameFilterStart() & lSourceRow(Strings2.TaskNameColumn()) & Strings2.PropertyNameFilterPart() & lSourceRow(Strings2.PropertyNameColumn()) & Strings2.FilterEnd())
+                                        lDetailRows = lTaskDetailsDataTable.Select(Strings2.TaskNameFilterStart() & Replace(lSourceRow(Strings2.TaskNameColumn()).ToString(), "'", "''") & Strings2.PropertyNameFilterPart() & Replace(lSourceRow(Strings2.PropertyNameColumn()).ToString(), "'", "''") & Strings2.FilterEnd())
 
                                         If lDetailRows IsNot Nothing And lDetailRows.Length > 0 Then
                                             lDetailRow = lDetailRows(0)
@@ -454,7 +456,7 @@ Namespace App.Credentials
                                 lDetailRow = Nothing
 
                                 If Not lTaskDetailsDataTable Is Nothing And lTaskDetailsDataTable.Rows.Count > 0 Then
-                                    lDetailRows = lTaskDetailsDataTable.Select(Strings2.TaskNameFilterStart() & lSourceRow(Strings2.TaskNameColumn()) & Strings2.SubPropertyNameFilterPart() & lSourceRow(Strings2.SubPropertyNameColumn()) & Strings2.FilterEnd())
+                                    lDetailRows = lTaskDetailsDataTable.Select(Strings2.TaskNameFilterStart() & Replace(lSourceRow(Strings2.TaskNameColumn()).ToString(), "'", "''") & Strings2.SubPropertyNameFilterPart() & Replace(lSourceRow(Strings2.SubPropertyNameColumn()).ToString(), "'", "''") & Strings2.FilterEnd())
 
                                     If lDetailRows IsNot Nothing And lDetailRows.Length > 0 Then
                                         lDetailRow = lDetailRows(0)
