@@ -392,6 +392,9 @@ Namespace App.Credentials
                             displayText = joinText & Strings2.dht() & selected.ToString() & Strings2.eug() & FormatComboBox.Text & Strings2.cqc() & FilterBuilding.FilterQuoter.Quote(value)
                         End If
                     End If
+                    If queryText Is Nothing Then
+                        Return
+                    End If
                     entry = New FieldEntry(displayText, queryText)
                     ItemsListBox.Items.Add(entry)
                     SelectButton.Text = Strings2.euu()
