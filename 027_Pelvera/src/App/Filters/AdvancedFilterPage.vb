@@ -153,9 +153,11 @@ Partial Class AdvancedFilterPage
 		Else
 			' Re-read from the stored rules so the list matches the settings after a cancelled
 			' dialog.
+			FileRuleListBox.Items.Clear()
 			AddConflictRulesInListBoxes(_conflictSettings.ConflictResolutionRule.StringRules, _
 										_conflictSettings.ConflictResolutionRule.StringCondition)
 		End If
+		conflictCreationWizard.Dispose()
 		' The page is marked dirty even when the dialog is cancelled.
 		MakeControlDirty(True)
 	End Sub
@@ -183,10 +185,12 @@ Partial Class AdvancedFilterPage
 											  _taskConflictSettings.ConflictResolutionRule.StringCondition)
 			End If
 		Else
+			FolderRuleListBox.Items.Clear()
 			AddConflictRulesInFileListBox(_taskConflictSettings.ConflictResolutionRule.StringRules, _
 										  _taskConflictSettings.ConflictResolutionRule.StringCondition)
 
 		End If
+		conflictCreationWizard.Dispose()
 		MakeControlDirty(True)
 	End Sub
 
@@ -209,14 +213,16 @@ Partial Class AdvancedFilterPage
 				Dim g As Graphics = e.Graphics
 				' The white fill paints over the selection colour, so a selected entry shows only
 				' its focus rectangle.
-				g.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-				g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New PointF(e.Bounds.X, e.Bounds.Y))
+				g.FillRectangle(Brushes.White, e.Bounds)
+				Using boldFont As New Font(e.Font, FontStyle.Bold)
+					g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), boldFont, Brushes.Red, New PointF(e.Bounds.X, e.Bounds.Y))
+				End Using
 				e.DrawFocusRectangle()
 			Else
 				e.DrawBackground()
 				Dim g As Graphics = e.Graphics
-				g.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-				g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, e.Bounds.Y))
+				g.FillRectangle(Brushes.White, e.Bounds)
+				g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), e.Font, Brushes.Black, New PointF(e.Bounds.X, e.Bounds.Y))
 				e.DrawFocusRectangle()
 			End If
 		End If
@@ -228,15 +234,17 @@ Partial Class AdvancedFilterPage
 			If e.Index = 0 AndAlso String.Equals(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), LocRM.GetString("tstAl"), StringComparison.InvariantCultureIgnoreCase) Then
 				e.DrawBackground()
 				Dim g As Graphics = e.Graphics
-				g.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-				g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New PointF(e.Bounds.X, e.Bounds.Y))
+				g.FillRectangle(Brushes.White, e.Bounds)
+				Using boldFont As New Font(e.Font, FontStyle.Bold)
+					g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), boldFont, Brushes.Red, New PointF(e.Bounds.X, e.Bounds.Y))
+				End Using
 				e.DrawFocusRectangle()
 
 			Else
 				e.DrawBackground()
 				Dim g As Graphics = e.Graphics
-				g.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-				g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, e.Bounds.Y))
+				g.FillRectangle(Brushes.White, e.Bounds)
+				g.DrawString(listBoxConditionAaccessLevel.Items.Item(e.Index).ToString(), e.Font, Brushes.Black, New PointF(e.Bounds.X, e.Bounds.Y))
 				e.DrawFocusRectangle()
 			End If
 		End If
