@@ -134,6 +134,7 @@ Partial Public Class ActivityView
 
         ' Modal, so the lines below run only after the viewer closes.
         actLogView.ShowDialog()
+        actLogView.Dispose()
 
         CType(_task, ITaskSettings).SetLastRunTime(_lastRunTime)
         lastValidationLabel.Visible = True
@@ -161,6 +162,7 @@ Partial Public Class ActivityView
         dialog.Text = My.Resources.activity_log_viewer
         dialog.BannerText = My.Resources.activity_log_viewer_banner
         dialog.ShowDialog(Me)
+        dialog.Dispose()
         dialog = Nothing
 
     End Sub
