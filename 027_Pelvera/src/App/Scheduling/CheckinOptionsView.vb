@@ -30,6 +30,8 @@ Namespace App.Scheduling
             End Get
         End Property
 
+        Private m_LoadFailed As Boolean = False
+
         Public Sub New(ByVal viewName As String, ByVal exportTaskSettings As App2.TaskSettings2)
             MyBase.New(viewName)
             m_TaskSettings = exportTaskSettings
@@ -41,6 +43,7 @@ Namespace App.Scheduling
 
             Contracts.GridHelper.SetActiveHandle(Me.Handle)
 
+            m_LoadFailed = False
             Try
                 ' The navigator's settings replace those passed to the constructor. If the cast
                 ' fails, the exception is swallowed and the rest of Load is skipped.
@@ -95,7 +98,9 @@ Namespace App.Scheduling
 
                 Me.IsDirty = True
 
-            Catch ex As Exception 'do nothing
+            Catch ex As Exception
+                ' The options shown were not read from the settings, so Save must not write them.
+                m_LoadFailed = True
 
             Finally
                 ' Runs on success and failure alike, so the grid handle set at the start of Load
@@ -109,6 +114,9 @@ Namespace App.Scheduling
         End Sub
         Public Overrides Sub Save()
             Try
+                If m_LoadFailed Then
+                    Return
+                End If
                 If CULeaveAsIsOption.Checked = True Then
                     m_TaskSettings.FileSettings.SetCheckedOutUserOption(App2.FileSettingsTypes.CheckedOutUserOptions.LeaveItemAsIs)
                 ElseIf CUOverwriteOption.Checked = True Then
