@@ -213,6 +213,7 @@ Partial Friend Class CredentialsPage
     Private Sub ProfileManagerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
         Dim ProfileForm As New ProfileDialog
         ProfileForm.ShowDialog(Me)
+        ProfileForm.Dispose()
         ' The dialog may add or remove profiles, so the list is reloaded after it closes.
         BindProfiles()
         UpdateDirtyState(True)
