@@ -456,7 +456,7 @@ Public Class CredentialsWizardView
         End If
 
         ' Nothing and "" compare equal in VB string comparison, so either one means not verified.
-        Return Me.URLTextBox.Tag <> "" Or Me.ACUTextBox.Tag <> "" Or (Not isNewTaskOrTaskEdit And Not IsDirty)
+        Return If(Me.TabControl.SelectedIndex = 0, Me.URLTextBox.Tag <> "", Me.ACUTextBox.Tag <> "") Or (Not isNewTaskOrTaskEdit And Not IsDirty)
 
     End Function
 
@@ -855,17 +855,34 @@ Public Class CredentialsWizardView
 
 #Region "Custom Methods"
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Private Function GetWarningIcon() As Icon
 
         Dim iconSize As System.Drawing.Size = System.Windows.Forms.SystemInformation.SmallIconSize
-        Dim iconImage As New Bitmap(iconSize.Width, iconSize.Height)
+        Using iconImage As New Bitmap(iconSize.Width, iconSize.Height)
 
-        Using iconGraphics As Graphics = Graphics.FromImage(iconImage)
+            Using iconGraphics As Graphics = Graphics.FromImage(iconImage)
 
-            iconGraphics.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            iconGraphics.DrawImage(System.Drawing.SystemIcons.Information.ToBitmap, New Rectangle(Point.Empty, iconSize))
+                iconGraphics.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                Using sourceImage As Bitmap = System.Drawing.SystemIcons.Information.ToBitmap
+                    iconGraphics.DrawImage(sourceImage, New Rectangle(Point.Empty, iconSize))
+                End Using
+            End Using
+            Dim hIcon As IntPtr = iconImage.GetHicon
+            Try
+                Using handleIcon As Icon = System.Drawing.Icon.FromHandle(hIcon)
+                    Return CType(handleIcon.Clone(), Icon)
+                End Using
+            Finally
+                Try
+                    DestroyIcon(hIcon)
+                Catch ex As DllNotFoundException
+                    ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+                Catch ex As EntryPointNotFoundException
+                End Try
+            End Try
         End Using
-        Return System.Drawing.Icon.FromHandle(iconImage.GetHicon)
     End Function
 
     ''' <summary>
