@@ -193,6 +193,7 @@ Public Class FileFolderRulesView
         Else
             Me.ShowConditions(Me.importContainer.GetConditions().GetOperators(), Me.importContainer.GetConditions().GetFields())
         End If
+        dialog.Dispose()
         ' The page is marked dirty even when the dialog is cancelled.
         Me.IsDirty = True
     End Sub
@@ -224,6 +225,7 @@ Public Class FileFolderRulesView
         Else
             Me.ShowFolderConditions(Me.SourceContainer.GetConditions().GetOperators(), Me.SourceContainer.GetConditions().GetFields())
         End If
+        dialog.Dispose()
         Me.IsDirty = True
     End Sub
     ''' <summary>
@@ -246,14 +248,16 @@ Public Class FileFolderRulesView
                 Dim gr As Graphics = e.Graphics
                 ' The white fill paints over the selection background that DrawBackground has just
                 ' drawn.
-                gr.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                gr.DrawString(list.Items(e.Index).ToString, New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New PointF(e.Bounds.X, e.Bounds.Y))
+                gr.FillRectangle(Brushes.White, e.Bounds)
+                Using boldFont As New Font(e.Font, FontStyle.Bold)
+                    gr.DrawString(list.Items(e.Index).ToString, boldFont, Brushes.Red, New PointF(e.Bounds.X, e.Bounds.Y))
+                End Using
                 e.DrawFocusRectangle()
             Else
                 e.DrawBackground()
                 Dim gr As Graphics = e.Graphics
-                gr.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                gr.DrawString(list.Items(e.Index).ToString, e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, e.Bounds.Y))
+                gr.FillRectangle(Brushes.White, e.Bounds)
+                gr.DrawString(list.Items(e.Index).ToString, e.Font, Brushes.Black, New PointF(e.Bounds.X, e.Bounds.Y))
                 e.DrawFocusRectangle()
             End If
         End If
@@ -266,14 +270,16 @@ Public Class FileFolderRulesView
 
                 e.DrawBackground()
                 Dim gr As Graphics = e.Graphics
-                gr.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                gr.DrawString(list.Items(e.Index).ToString, New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New PointF(e.Bounds.X, e.Bounds.Y))
+                gr.FillRectangle(Brushes.White, e.Bounds)
+                Using boldFont As New Font(e.Font, FontStyle.Bold)
+                    gr.DrawString(list.Items(e.Index).ToString, boldFont, Brushes.Red, New PointF(e.Bounds.X, e.Bounds.Y))
+                End Using
                 e.DrawFocusRectangle()
             Else
                 e.DrawBackground()
                 Dim gr As Graphics = e.Graphics
-                gr.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                gr.DrawString(list.Items(e.Index).ToString, e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, e.Bounds.Y))
+                gr.FillRectangle(Brushes.White, e.Bounds)
+                gr.DrawString(list.Items(e.Index).ToString, e.Font, Brushes.Black, New PointF(e.Bounds.X, e.Bounds.Y))
                 e.DrawFocusRectangle()
             End If
         End If
