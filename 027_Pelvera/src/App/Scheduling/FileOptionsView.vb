@@ -54,6 +54,22 @@ Public Class FileOptionsView
         ' Save, and the existing-file choices are hidden.
         If CType(taskSettings, ITaskSettings).GetProviderName() = ResourceStrings.ProviderNone() Then
             taskSettings.ExportSourceUserOptions().setExistingFileSettingsOptions(FileSettingsTypes.ExistingFileSettingsOptions.CreateNewVersion)
+            DonotOverwriteFileRadioButton.Checked = False
+            OverwriteFileRadioButton.Checked = False
+            CreateNewFileRadioButton.Checked = False
+            CreateNewVersionRadioButton.Checked = True
+            ' The checked-out choice is shown from the settings, as for a stored CreateNewVersion, so
+            ' Save keeps it.
+            If Not taskSettings.GetScheduleOptions().PerformFrequentUpdate() Then
+                Select Case taskSettings.ExportSourceUserOptions().getCheckedOutOptions()
+                    Case FileSettingsTypes.CheckedOutUserOptions.LeaveAsIs
+                        CULeaveAsIsOption.Checked = True
+                    Case FileSettingsTypes.CheckedOutUserOptions.Overwrite
+                        CUOverwriteOption.Checked = True
+                    Case FileSettingsTypes.CheckedOutUserOptions.CheckIn
+                        CUCheckinOption.Checked = True
+                End Select
+            End If
             FileOptionsPanel.Visible = False
             CheckedOutFillerPanel.Visible = False
             SupressVersionCheckbox.Visible = True
