@@ -283,6 +283,7 @@ Friend Class MappingWizardView
         Dim selectedPermissionItem As String = Me.cboPermissionMapping.Text
         Dim mapping As New MappingWizard.MappingWizardForm(True)
         mapping.ShowDialog(Me)
+        mapping.Dispose()
 
         processStatusUpdater.StartProcess(Me, "load", Nothing)
         Me.cboDomainMapping.SelectedIndex = Me.cboDomainMapping.FindStringExact(selectedDomainItem)
