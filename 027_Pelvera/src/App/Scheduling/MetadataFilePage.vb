@@ -972,11 +972,14 @@ Public Class MetadataFilePage
                 If taskSettings.GetBatchSettings().GetMetadataFilePath() = txtFileName.Text Then
                     Me.txtFileName.ForeColor = Color.Gray
                     ' If this changes the checkbox while suppressEvents is False, its
-                    ' CheckedChanged handler runs. Unchecking there empties the file name and
-                    ' clears all content.
+                    ' CheckedChanged handler runs. The unchecking below is done with events
+                    ' suppressed, so the typed name and the content stay.
                     Me.UseBatchFileAsMetadataCheckBox.Checked = True
                 Else
+                    Dim wasSuppressed As Boolean = suppressEvents
+                    suppressEvents = True
                     Me.UseBatchFileAsMetadataCheckBox.Checked = False
+                    suppressEvents = wasSuppressed
                     Me.txtFileName.ForeColor = Color.Black
                 End If
                 Exit Sub
@@ -1008,7 +1011,10 @@ Public Class MetadataFilePage
                 Me.txtFileName.ForeColor = Color.Gray
                 Me.UseBatchFileAsMetadataCheckBox.Checked = True
             Else
+                Dim wasSuppressed As Boolean = suppressEvents
+                suppressEvents = True
                 Me.UseBatchFileAsMetadataCheckBox.Checked = False
+                suppressEvents = wasSuppressed
                 Me.txtFileName.ForeColor = Color.Black
             End If
         Catch ex As Exception
