@@ -595,14 +595,30 @@ Friend Class MoveFilesPage
         ' The image is scaled to the system small-icon size, for example 16 by 16 at normal DPI,
         ' before it is turned into an icon.
         Dim overlaySize As Size = SystemInformation.SmallIconSize
-        Dim overlayHicon As New Bitmap(overlaySize.Width, overlaySize.Height)
-        Using overlayGraphics As Graphics = Graphics.FromImage(overlayHicon)
-            Dim overlayImage As Bitmap = My.Resources.ITAGNDA
-            overlayGraphics.InterpolationMode = InterpolationMode.HighQualityBicubic
-            overlayGraphics.DrawImage(overlayImage, New Rectangle(Point.Empty, overlaySize))
+        Using overlayHicon As New Bitmap(overlaySize.Width, overlaySize.Height)
+            Using overlayGraphics As Graphics = Graphics.FromImage(overlayHicon)
+                Using overlayImage As Bitmap = My.Resources.ITAGNDA
+                    overlayGraphics.InterpolationMode = InterpolationMode.HighQualityBicubic
+                    overlayGraphics.DrawImage(overlayImage, New Rectangle(Point.Empty, overlaySize))
+                End Using
+            End Using
+            Dim hIcon As IntPtr = overlayHicon.GetHicon()
+            Try
+                Using tempIcon As Icon = Icon.FromHandle(hIcon)
+                    Return CType(tempIcon.Clone(), Icon)
+                End Using
+            Finally
+                Try
+                    DestroyIcon(hIcon)
+                Catch ex As DllNotFoundException
+                    ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+                Catch ex As EntryPointNotFoundException
+                End Try
+            End Try
         End Using
-        Return Icon.FromHandle(overlayHicon.GetHicon())
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 #End Region
 
 #Region "  DataGridView Cell Addtion in Thread Safe Area "
