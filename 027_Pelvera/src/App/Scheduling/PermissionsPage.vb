@@ -147,8 +147,9 @@ Friend Class PermissionsPage
     Private Sub BtnLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoad.Click
         ' The list is reloaded after the dialog closes so new or removed profiles show; the
         ' selection goes back to the default item.
-        Dim dialog As New ActivityDialogs.ProfileDialog
-        dialog.ShowDialog(Me)
+        Using dialog As New ActivityDialogs.ProfileDialog
+            dialog.ShowDialog(Me)
+        End Using
         LoadProfiles()
     End Sub
 
