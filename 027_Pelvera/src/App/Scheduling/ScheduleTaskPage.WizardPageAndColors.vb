@@ -109,10 +109,10 @@ Partial Friend Class ScheduleTaskPage
 			_isInteractiveSelected = True
 		End If
 		LoadRunAsSettings()
-		' Both authentication choices go back to index 0 on every Load. Save maps index 0 to
-		' Active Directory, so the user must pick another mode again after each visit to the page.
-		AuthenticationComboBox.SelectedIndex = 0
-		InteractiveAuthenticationCombobox.SelectedIndex = 0
+		' Both authentication choices go to index 0 only when nothing is selected yet. Save maps
+		' index 0 to Active Directory, and a mode already chosen is kept.
+		If AuthenticationComboBox.SelectedIndex < 0 Then AuthenticationComboBox.SelectedIndex = 0
+		If InteractiveAuthenticationCombobox.SelectedIndex < 0 Then InteractiveAuthenticationCombobox.SelectedIndex = 0
 		ShowSchedulePage()
 		ShowInteractiveAuthentication()
 		If _TaskSettings.ScheduleTask.EnableSchedule Then
@@ -392,8 +392,7 @@ Partial Friend Class ScheduleTaskPage
 			ApplyScheduleSettings()
 		End If
 		' This runs whether or not the page was dirty. Errors while creating the folder or saving
-		' the settings are logged, and the task list is still added to the all-list XML
-		' afterwards.
+		' the settings are logged, and the task list is then not added to the all-list XML.
 		If (_TaskSettings.SelectedExportOption.StartsWith(ResourceStrings.AllListExportOption())) Then
 			Try
 				If Not (_TaskSettings Is Nothing) Then
@@ -412,6 +411,7 @@ Partial Friend Class ScheduleTaskPage
 				End If
 			Catch ex As Exception
 				ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.AllListTitle(), ResourceStrings.ErrorCaption(), ex.Message)
+				Return
 			End Try
 			_TaskSettings.AddTaskListToAllListXML(AppPaths.GetSelectedProfileName())
 			Me.IsDirty = False
@@ -421,6 +421,10 @@ Partial Friend Class ScheduleTaskPage
 	End Sub
 	Private Sub LoadColors()
 		Try
+			Dim previousName As String = Nothing
+			If TypeOf cbColor.SelectedItem Is ColorItem Then
+				previousName = CType(cbColor.SelectedItem, ColorItem).Name
+			End If
 			' Clearing first keeps the list free of duplicates, because Load runs every time the
 			' page is shown.
 			cbColor.Items.Clear()
@@ -441,6 +445,14 @@ Partial Friend Class ScheduleTaskPage
 			' The default entry is added after the palette entries, so a palette that already
 			' holds it keeps its own colour.
 			EnsureDefaultColor()
+			If previousName IsNot Nothing Then
+				For Each item As Object In cbColor.Items
+					If TypeOf item Is ColorItem AndAlso CType(item, ColorItem).Name = previousName Then
+						cbColor.SelectedItem = item
+						Exit For
+					End If
+				Next
+			End If
 		Catch ex As Exception
 			ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ProductName(), ResourceStrings.ColorLoadFailedMessage(), ex.Message)
 		End Try
