@@ -486,6 +486,7 @@ Namespace App.Scheduling
                 Instance.ScheduleTaskSettings.HasPasswordChanged = True
                 PasswordDialogue.DoDataExchange(False)
             End If
+            PasswordDialogue.Dispose()
             PasswordDialogue = Nothing
         End Sub
 
@@ -503,6 +504,7 @@ Namespace App.Scheduling
                 AdvancedOptionsDialog.DoDataExchange(False)
                 BuildScheduleDescription()
             End If
+            AdvancedOptionsDialog.Dispose()
             AdvancedOptionsDialog = Nothing
         End Sub
 
@@ -517,6 +519,7 @@ Namespace App.Scheduling
                 MonthOptionsDialog.DoDataExchange(False)
                 BuildScheduleDescription()
             End If
+            MonthOptionsDialog.Dispose()
             MonthOptionsDialog = Nothing
         End Sub
 
@@ -583,6 +586,7 @@ Namespace App.Scheduling
             Else
                 SelectedUserName = ProfileList.Text
             End If
+            PM.Dispose()
 
             RefreshProfileLists(True)
             SelectComboItem(ProfileList, SelectedUserName)
