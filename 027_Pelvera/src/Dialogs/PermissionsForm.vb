@@ -213,6 +213,8 @@ Public Class PermissionsForm
                 End If
             End If
         Catch ex As Exception
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -272,6 +274,7 @@ Public Class PermissionsForm
                         TaskListAssignListItems(Folderpath, 1)
                     End If
                 Catch ex As Exception
+                    LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dbc(), ex.Message)
                 End Try
             Case Strings2.dng()
                 _TaskListAssignObj.__n31a2719482419b0b956ec4ca(True)
@@ -309,6 +312,10 @@ Public Class PermissionsForm
                                     End If
                                 End If
                             Next
+                            If listItem IsNot Nothing Then
+                                listItem.Dispose()
+                                listItem = Nothing
+                            End If
                         Else
                             For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
                                 If _AssignListPermission Then
@@ -625,6 +632,7 @@ Public Class PermissionsForm
     Private Sub CurrentContextItem_Click(sender As Object, e As EventArgs) Handles CurrentContextItem.Click
         CredentialSplitButton.Text = CStr(CallByName(sender, Strings2.dmu(), CallType.Get))
         _SiteCredential = CredentialCache.DefaultCredentials
+        _SiteNetworkCredential = New NetworkCredential
     End Sub
 
     Private Sub DifferentContextItem_Click(sender As Object, e As EventArgs) Handles DifferentContextItem.Click
@@ -647,13 +655,11 @@ Public Class PermissionsForm
 
     Private Sub TaskListAssign(ByVal requestObject As Object, ByVal requestType As String)
         ' Assigning the WithEvents field attaches the BackgroundTaskCompleted handler to this new
-        ' instance, and setting it to Nothing below detaches it. Every request therefore gets its
-        ' own task object.
+        ' instance. Every request therefore gets its own task object.
         _TaskListAssignObj = New BackgroundTask(True, ProcessStartThreadUsage.NewThread)
         ' Repaints the form before the request starts.
         Me.Refresh()
         _TaskListAssignObj.__n8ac99317c1eaf9a81127e756(Me, requestType, requestObject)
-        _TaskListAssignObj = Nothing
     End Sub
 End Class
 End Namespace
