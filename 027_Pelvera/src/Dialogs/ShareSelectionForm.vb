@@ -60,6 +60,7 @@ Public Class ShareSelectionForm
     Private WithEvents ScanTask As WizardViews.BackgroundTask
     Private localOnly As Boolean
     Private allSharePointDomain As Boolean
+    Private scanFailed As Boolean = False
     ''' <summary>
     ''' The setters replace the backing list. Scan results are appended to whichever list is set,
     ''' skipping names already present, and nothing in this class clears them.
@@ -97,6 +98,7 @@ Public Class ShareSelectionForm
     ''' </summary>
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Try
+            Me.scanFailed = False
             Me.RunTask(Nothing, Strings2.dpe)
             If Me.selectedPaths Is Nothing OrElse Me.selectedPaths.Count = 0 Then
                 System.Windows.Forms.MessageBox.Show(Strings2.dpf, Strings2.dpg, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
@@ -118,7 +120,11 @@ Public Class ShareSelectionForm
                     Me.RunTask(New Object() {srcPath, 1}, Strings2.dne)
                 End If
             Next
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            If Me.scanFailed Then
+                Me.DialogResult = Windows.Forms.DialogResult.None
+            Else
+                Me.DialogResult = Windows.Forms.DialogResult.OK
+            End If
 
         Catch ex As Exception
         End Try
@@ -143,6 +149,9 @@ Public Class ShareSelectionForm
                         Me.ScanPath(folderPath, isShared)
                     End If
                 Catch ex As Exception
+                    Me.scanFailed = True
+                    LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
+                    System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 Finally
                 End Try
             Case Strings2.dnf
@@ -322,6 +331,7 @@ Public Class ShareSelectionForm
 
     End Sub
     Private Sub CurrentContextItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurrentContextItem.Click
+        credential = New System.Net.NetworkCredential
         CredentialButton.Text = sender.ToolTipText
     End Sub
 
@@ -396,7 +406,7 @@ Public Class ShareSelectionForm
                     path = Strings2.czc & path.Substring(path.IndexOf(Strings2.cqn))
                 ElseIf path.StartsWith(Strings2.daw) Then
                     path = CStr(node.Tag)
-                    bCancelTreeLoading = True
+                    bCancelTreeLoading = bCancelTreeLoading OrElse node.GetNodeCount(False) = 0
                 End If
                 Me.LoadFolders(path, node, bCancelTreeLoading)
         End Select
@@ -866,7 +876,7 @@ Public Class ShareSelectionForm
                 If node.FullPath.StartsWith(Strings2.cyz) Then
 
                     Me.SourcePathBox.Text = CStr(node.Tag)
-                    Me.ScanTask.__n8ac99317c1eaf9a81127e756(Me, Strings2.Ф, node)
+                    Me.RunTask(node, Strings2.Ф)
                 Else
                     Dim abcPath As String = node.FullPath
                     If abcPath.StartsWith(Strings2.cza) Then
