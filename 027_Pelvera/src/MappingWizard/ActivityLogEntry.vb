@@ -271,6 +271,7 @@ Partial Friend Class ActivityLogEntry
         ' ShowDialog is modal, so this call blocks until the dialog closes; this entry is passed
         ' as the owner.
         dlgLogFileViewDialog.ShowDialog(Me)
+        dlgLogFileViewDialog.Dispose()
         dlgLogFileViewDialog = Nothing
     End Sub
 
