@@ -225,7 +225,7 @@ Partial Public Class ActivityLogExporter
                             ' matching elements in the log.
                             Index += 1
 
-                            If FolderUploadFileCount_Temp > 0 Or FolderDownloadFileCount_Temp > 0 Then
+                            If FolderUploadFileCount > 0 Or FolderDownloadFileCount > 0 Then
                                 ' MyReports and RecordAnnotations tasks get no upload cell and
                                 ' show FileCountSuffix in place of a size. Every branch below that
                                 ' builds a row or total follows the same split, so a layout change
@@ -274,12 +274,12 @@ Partial Public Class ActivityLogExporter
                                                                        DownloadFileCount_Lib_Temp.ToString(ResourceStrings.NumberFormat_()) & ResourceStrings.Backslash_() & DownloadRecordFilesCount_Lib_Temp.ToString(ResourceStrings.NumberFormat_()) & ResourceStrings.FileCountSuffix_(),
                                                                        UploadFileCount_Lib_Temp.ToString(ResourceStrings.NumberFormat_()) & ResourceStrings.Backslash_() & UploadRecordsFilesCount_Lib_Temp.ToString(ResourceStrings.NumberFormat_()) & ResourceStrings.FileCountSuffix_()})
                                 End If
-
-                                ' The / operator divides as Double, and CInt rounds halves to
-                                ' even. Index 1 of 8 gives 12.5, reported as 12; Index 3 of 8
-                                ' gives 37.5, reported as 38.
-                                ProgressNotifier.OnProcessStatusUpdate(ResourceStrings.ProductStatistics_(), CInt((Index / Itemcount) * 100))
                             End If
+
+                            ' The / operator divides as Double, and CInt rounds halves to
+                            ' even. Index 1 of 8 gives 12.5, reported as 12; Index 3 of 8
+                            ' gives 37.5, reported as 38.
+                            ProgressNotifier.OnProcessStatusUpdate(ResourceStrings.ProductStatistics_(), CInt((Index / Itemcount) * 100))
                         Next
 
                         ' The total row picks its layout from the summed folder counts. It uses
