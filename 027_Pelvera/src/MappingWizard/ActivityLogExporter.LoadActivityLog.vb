@@ -54,7 +54,7 @@ Partial Public Class ActivityLogExporter
                 ' Matches the element only when EnableUsers is exactly "True", a case-sensitive
                 ' string compare, and ReportID equals _reportId. A ReportID that is not an integer
                 ' makes Integer.Parse throw, which the outer Catch logs.
-                Dim availableUserIds = (From data In _permXml.Elements Where data.Attribute(Constants.EnableUsers).Value = "True" And Integer.Parse(data.Attribute(Constants.ReportID).Value) = _reportId And (Not data.Attribute(Constants.EnableUsers) Is Nothing))
+                Dim availableUserIds = (From data In _permXml.Elements Where (Not data.Attribute(Constants.EnableUsers) Is Nothing) AndAlso data.Attribute(Constants.EnableUsers).Value = "True" And Integer.Parse(data.Attribute(Constants.ReportID).Value) = _reportId)
 
                 ' The option rows are written only when exactly one element matches. With zero or
                 ' several matches, xe stays Nothing and the code falls through to the user
@@ -108,8 +108,7 @@ errorcohead:
 
                 If Not _userXml Is Nothing Then
                     Dim cnt As Integer = 0
-                    ' Counts every child of the permission root. This is the denominator for the
-                    ' progress figure written in the group loop below.
+                    ' Counts every child of the permission root.
                     Dim userCounts As Integer = _userXml.Elements.Count()
                     For Each userdata In _userXml.Elements
 
@@ -166,7 +165,7 @@ errorcohead:
 
                     ' Group data is read from the key-file element xe, not from the user element,
                     ' and is written once after all users.
-                    Dim groupData = xe.Elements.Where(Function(data) data.Name.LocalName = Constants.SiteGroupsGroupName)
+                    Dim groupData = If(xe Is Nothing, Enumerable.Empty(Of XElement)(), xe.Elements).Where(Function(data) data.Name.LocalName = Constants.SiteGroupsGroupName)
 
 
                     For Each groups In groupData.ToList()
@@ -197,10 +196,10 @@ errorcohead:
                         WriteRow(_grv, New Object() {"", ""}, False, DataGridViewContentAlignment.TopLeft, DataGridViewContentAlignment.TopLeft, "")
 
                         cnt += 1
-                        ' cnt counts group blocks, while userCounts counts user elements. VB "/"
+                        ' cnt counts group blocks and is divided by the number of group blocks. VB "/"
                         ' divides as Double and CInt rounds half to even, so 2 of 4 gives 50 and 1
                         ' of 8 gives 12.5, which becomes 12.
-                        ProgressNotifier.OnProcessStatusUpdate(CommonConstants.GetResult, CInt(cnt / userCounts * 100))
+                        ProgressNotifier.OnProcessStatusUpdate(CommonConstants.GetResult, CInt(cnt / groupData.Count() * 100))
                     Next
 
                 End If
