@@ -87,7 +87,7 @@ Partial Public Class ActivityLogExporter
 
                         BindPropertyValue(designGridLayout, New Object() {"", ""}, False, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, "")
                         BindPropertyValue(designGridLayout, New Object() {AppTexts.PROCESS_STATUS, AppTexts.CSV_VERSION, AppTexts.PROCESSLOG_VERSION_11}, True, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, "")
-                        BindPropertyValue(designGridLayout, New Object() {"", AppTexts.RESULT, MoveLogData.Attribute(AppConstant.ATTRIBUTE_MOVEDETAILS_MESSAGE)}, False, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, "")
+                        BindPropertyValue(designGridLayout, New Object() {"", AppTexts.RESULT, If(MoveLogData.Attribute(AppConstant.ATTRIBUTE_MOVEDETAILS_MESSAGE) Is Nothing, "", MoveLogData.Attribute(AppConstant.ATTRIBUTE_MOVEDETAILS_MESSAGE).Value)}, False, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, "")
                         Dim successStep As String = CStr(MoveLogData.Attribute(AppConstant.STEP).Value)
                         BindPropertyValue(designGridLayout, New Object() {"", "Step", successStep}, False, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, System.Windows.Forms.DataGridViewContentAlignment.TopLeft, "")
                         If ((CInt(SuccessMoveResult)) <> -1 And Not (TaskType = AppConstant.MOVERETENTIONCONTENT Or TaskType = AppConstant.COPYRETENTIONCONTENT)) Then
