@@ -146,6 +146,7 @@ Partial Public Class ActivityLogExporter
 
                 dgView.SelectionMode = DataGridViewSelectionMode.CellSelect
                 dgView.BackgroundColor = Color.FromKnownColor(KnownColor.Window)
+                Contracts.GridHelper.LockWindowUpdate(IntPtr.Zero)
 
             Case ResourceStrings.ErrorListViewName()
                 Dim dgView As DataGridView = DirectCast(DirectCast(ErrorListNode, GridContainer).ContentView, DataGridView)
