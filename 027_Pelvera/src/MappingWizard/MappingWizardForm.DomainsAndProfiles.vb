@@ -179,6 +179,7 @@ Partial Public Class MappingWizardForm
             arrProfiles = Nothing
         End Try
 
+        Return result
     End Function
     Private Sub ClearProfiles()
         Try
@@ -307,15 +308,15 @@ Partial Public Class MappingWizardForm
                                 ddListName = ddListName.Substring(ddListName.IndexOf(TaskWizard.ResourceStrings.ListNameSeparator) + 1)
                             End If
 
-                            miItm = ddListView.Items.Add(ddItemR.Id.ToString, ddListName, 3)
+                            miItm = DirectCast(ddListView.Invoke(New Func(Of ListViewItem)(Function() ddListView.Items.Add(ddItemR.Id.ToString, ddListName, 3))), ListViewItem)
                             ddListView.Invoke(New AddItemDelegate(AddressOf ddListView.Groups(0).Items.Add), miItm)
                         ElseIf ddItemR.ItemType = ListingItem.MemberType.Document Then
 
-                            Dim miPagesLib As ListViewItem = ddListView.Items.Add(ddItemR.Id.ToString, ddItemR.Title, 3)
+                            Dim miPagesLib As ListViewItem = DirectCast(ddListView.Invoke(New Func(Of ListViewItem)(Function() ddListView.Items.Add(ddItemR.Id.ToString, ddItemR.Title, 3))), ListViewItem)
                             ddListView.Invoke(New AddItemDelegate(AddressOf ddListView.Groups(1).Items.Add), miPagesLib)
 
                         Else
-                            Dim miDocumentLibrary As ListViewItem = ddListView.Items.Add(ddItemR.Id.ToString, ddItemR.Title, 3)
+                            Dim miDocumentLibrary As ListViewItem = DirectCast(ddListView.Invoke(New Func(Of ListViewItem)(Function() ddListView.Items.Add(ddItemR.Id.ToString, ddItemR.Title, 3))), ListViewItem)
                             ddListView.Invoke(New AddItemDelegate(AddressOf ddListView.Groups(2).Items.Add), miDocumentLibrary)
                         End If
 
@@ -323,7 +324,7 @@ Partial Public Class MappingWizardForm
 
                         Dim ddAte As FileListingItem = DirectCast(result, FileListingItem)
 
-                        miItm = ddListView.Items.Add(ddAte.FileName, ddAte.FileName, 0)
+                        miItm = DirectCast(ddListView.Invoke(New Func(Of ListViewItem)(Function() ddListView.Items.Add(ddAte.FileName, ddAte.FileName, 0))), ListViewItem)
 
                         ddListView.Invoke(New AddItemDelegate(AddressOf ddListView.Groups(0).Items.Add), miItm)
 
