@@ -66,7 +66,7 @@ Partial Public Class MappingWizardForm
             Case ProcessNames.LoadSourceUsers
                 processStatusUpdater.MarqueeStyle = True
                 Try
-                    Dim rootDirectoryEntry As New DirectoryEntry()
+                    Using rootDirectoryEntry As New DirectoryEntry()
                     rootDirectoryEntry.Path = GlobalConstants.rootLDAPPATH
 
                     ' Only direct children of the LDAP root are scanned. The schema class must
@@ -78,7 +78,9 @@ Partial Public Class MappingWizardForm
                             ' bar stays in marquee style.
                             processStatusUpdater.OnProcessStatusUpdate(DocKITStringConstants.processLoadSourceUsers, 100)
                         End If
+                        directoryEntry.Dispose()
                     Next directoryEntry
+                    End Using
                 Catch aex As ApplicationException
                     ' An ApplicationException is logged and the step carries on. Any other
                     ' exception is logged and the step returns. In both cases the Finally block
@@ -105,9 +107,11 @@ Partial Public Class MappingWizardForm
                     Dim sourceData As ImportResult = destinationUserManagerLoadUserProfiles.GetUserProfiles(ExistingTemplate, StatusInfo, Nothing)
                     ' The target list is emptied before the new request fills it, so users from an
                     ' earlier load are not kept.
-                    DestinationUsersListView.BeginUpdate()
-                    DestinationUsersListView.Items.Clear()
-                    DestinationUsersListView.EndUpdate()
+                    Me.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
+                                                                         DestinationUsersListView.BeginUpdate()
+                                                                         DestinationUsersListView.Items.Clear()
+                                                                         DestinationUsersListView.EndUpdate()
+                                                                     End Sub))
                     ' The last argument is True here for users, and False in the permissions case
                     ' below.
                     Dim uiTreeNode As New ListLoadRequest(sourceData.GetSources(), sourceData.GetSourceCollection().GetChildSources(), DefinitionType.None, Me, DestinationUsersListView, True)
@@ -131,9 +135,11 @@ Partial Public Class MappingWizardForm
                     End If
                     Dim StatusInfo As String = ""
                     Dim sourcePermissionData As ImportResult = destinationUserManagerLoadUserPermission.GetUserProfiles(ExistingTemplate, StatusInfo, Nothing)
-                    DestinationPermissionListView.BeginUpdate()
-                    DestinationPermissionListView.Items.Clear()
-                    DestinationPermissionListView.EndUpdate()
+                    Me.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
+                                                                         DestinationPermissionListView.BeginUpdate()
+                                                                         DestinationPermissionListView.Items.Clear()
+                                                                         DestinationPermissionListView.EndUpdate()
+                                                                     End Sub))
                     Dim uiTreeNode As New ListLoadRequest(sourcePermissionData.GetSources(), sourcePermissionData.GetSourceCollection().GetChildSources(), DefinitionType.None, Me, DestinationPermissionListView, False)
                     destinationUserManagerLoadUserPermission.GettingUsernames(RequestType.GettingSPPermissions, uiTreeNode, True, "")
                 Catch ex As Exception
@@ -251,9 +257,9 @@ Partial Public Class MappingWizardForm
                         For Each currentPermission In permissionsMappingProperties.PermissionsMapping.PermissionsList
                             SetPropertyMapping(currentPermission.Source, currentPermission.Destination)
                         Next
-                        IsCheckedProgramatically = False
-                        chkMapDependents.Checked = permissionsMappingProperties.CheckDependents()
                         IsCheckedProgramatically = True
+                        chkMapDependents.Checked = permissionsMappingProperties.CheckDependents()
+                        IsCheckedProgramatically = False
                     Case 4
                         SetWizardPage(MappingConfigPages.CharacterMapping)
                         ' A new CharacterMapper is created on every selection, so no state carries
