@@ -230,7 +230,7 @@ Partial Public Class MappingWizardForm
                 Case ResourceStrings.CharacterMappingsGroupName()
                     groupIndex = 4
                 Case ResourceStrings.OtherMappingsGroupName()
-                    groupIndex = 6
+                    groupIndex = 5
             End Select
             ' The first node whose text equals the item's text is selected, and later duplicates
             ' are never reached.
@@ -263,7 +263,7 @@ Partial Public Class MappingWizardForm
                 Case ResourceStrings.CharacterMappingsGroupName()
                     groupIndex = 4
                 Case ResourceStrings.OtherMappingsGroupName()
-                    groupIndex = 6
+                    groupIndex = 5
             End Select
             For Each node As TreeNode In TemplateTreeView.Nodes(groupIndex).Nodes
                 If node.Text = selectedItem.Text Then
