@@ -113,7 +113,7 @@ Partial Public Class MappingWizardForm
             requireSystemDateColumns = From clmns As MappingColumns In DocumentMetadata.ColumnMapping.Columns.Where(Function(requireCheck) requireCheck.DestinationField.Equals("File creation date", StringComparison.InvariantCultureIgnoreCase))
             If requireSystemDateColumns.Count = 0 Then
 
-                DocumentMetadata.ColumnMapping.Columns.Add(New MappingColumns(Common.SystemDateListTitle, Common.SystemUserListTitle, Common.SystemDateTypeListTitle, ""))
+                DocumentMetadata.ColumnMapping.Columns.Add(New MappingColumns(Common.SystemDateListTitle, Common.SystemDateListTitle, Common.SystemDateTypeListTitle, ""))
 
             End If
 
@@ -209,6 +209,7 @@ Partial Public Class MappingWizardForm
             fileLeafRefItem = New ListViewItem(Common.FileNameField, 1)
             fileLeafRefItem.Name = Common.FileNameField
             defaultGroup = ItemsToMapListView.Groups(0)
+            defaultGroup.Items.Add(fileLeafRefItem)
             ItemsToMapListView.Items.Add(fileLeafRefItem)
 
             ' This row always starts as UseOriginal, showing Common.ImportEmpty and an empty
