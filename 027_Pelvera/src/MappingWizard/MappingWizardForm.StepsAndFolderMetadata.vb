@@ -433,7 +433,7 @@ Namespace MappingWizard
                                 DocumentMetadata.MetadataSettings.FolderContentApprovalStatusColumnName = colData
                             Case Else
                                 DocumentMetadata.MetadataSettings.FolderContentApprovalStatus = MetadataContentApprovalStatusOptions.Standard
-                                DocumentMetadata.MetadataSettings.FolderContentApprovalStatusColumnName = defaultSelectedColumn
+                                DocumentMetadata.MetadataSettings.FolderContentApprovalStatusColumnName = ""
                         End Select
 
                         ' Stored for every option, including the Case Else branch.
