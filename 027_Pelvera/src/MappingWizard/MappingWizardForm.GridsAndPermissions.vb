@@ -32,10 +32,10 @@ Partial Public Class MappingWizardForm
     Private Sub ModifyListView(new_destination As String, new_type As String, new_source As String, new_default As String, _isItemExists As Boolean) Implements MetadataMappingContracts.IApprovalMappingView.ModifyListView
         Try
             AddOrUpdateMappingItem(new_destination, new_type, new_source, new_default, _isItemExists)
-        Catch ex As Exception
-
-        Finally
             isMappingModified = True
+        Catch ex As Exception
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+        Finally
             IsLoading = True
         End Try
     End Sub
@@ -111,7 +111,7 @@ Partial Public Class MappingWizardForm
             If selectedItem.SubItems(3).Tag Is Nothing Then
                 mAlternateValueIndex = 0
             Else
-                mAlternateValueIndex = CInt(IIf(String.IsNullOrEmpty(CStr(selectedItem.SubItems(3).Tag)), 0, Integer.Parse(CStr(selectedItem.SubItems(3).Tag))))
+                mAlternateValueIndex = If(String.IsNullOrEmpty(CStr(selectedItem.SubItems(3).Tag)), 0, Integer.Parse(CStr(selectedItem.SubItems(3).Tag)))
             End If
         End If
     End Sub
@@ -119,20 +119,18 @@ Partial Public Class MappingWizardForm
     Private Sub ModifyDomainGridView(new_source As String, new_destination As String) Implements MetadataMappingContracts.IMappingGrids.ModifyDomainGridView
         Try
             SetColumnMapping(new_source, new_destination)
-        Catch ex As Exception
-
-        Finally
             isUserModified = True
+        Catch ex As Exception
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub ModifyUserGridView(new_source As String, new_destination As String) Implements MetadataMappingContracts.IMappingGrids.ModifyUserGridView
         Try
             SetFileMapping(new_source, new_destination)
-        Catch ex As Exception
-
-        Finally
             isUserModified = True
+        Catch ex As Exception
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -167,10 +165,9 @@ Partial Public Class MappingWizardForm
     Private Sub ModifyPermissionGridView(new_source As String, new_destination As String) Implements MetadataMappingContracts.IPermissionMapping.ModifyPermissionGridView
         Try
             SetPropertyMapping(new_source, new_destination)
-        Catch ex As Exception
-
-        Finally
             isPermissionModified = True
+        Catch ex As Exception
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -231,7 +228,7 @@ Partial Public Class MappingWizardForm
     End Sub
 
     Private Sub ShowCredentialsDialog()
-        Dim loginForm As New ActivityDialogs.CredentialsDialog(False, True)
+        Using loginForm As New ActivityDialogs.CredentialsDialog(False, True)
 
         ' Cancel leaves the earlier destination URL, provider, credentials and authentication mode
         ' unchanged.
@@ -242,6 +239,7 @@ Partial Public Class MappingWizardForm
             DestinationAuthenticationMode = loginForm.AuthenticationMode
             processStatusUpdater.StartProcess(Me, ResourceStrings.PermissionMap_TargetLoginProcess(), Nothing)
         End If
+        End Using
     End Sub
 
     Private Sub AddSourcePermissions()
@@ -406,7 +404,7 @@ Partial Public Class MappingWizardForm
             isPermissionModified = True
             IsLoading = True
         Catch ex As Exception
-
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         Finally
             UncheckAndDeselectItems(SourcePermissionListView)
             UncheckAndDeselectItems(DestinationPermissionListView)
@@ -456,7 +454,7 @@ Partial Public Class MappingWizardForm
 
     Private Sub LoadUsersIntoList(listView As ListView, Optional ByVal isSource As Boolean = False)
 
-        Dim userPicker As New ActivityDialogs.UserPickerDialog()
+        Using userPicker As New ActivityDialogs.UserPickerDialog()
         If userPicker.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' The existing items are cleared only after OK, so Cancel keeps the current list.
             listView.Items.Clear()
@@ -481,7 +479,7 @@ Partial Public Class MappingWizardForm
                 End If
 
             Next
-            listView.Visible = userPicker.UsersList.Count > 0
+            listView.Visible = listView.Items.Count > 0
             If isSource = True Then
                 pnlLoadSource.Visible = Not listView.Visible
             Else
@@ -489,6 +487,7 @@ Partial Public Class MappingWizardForm
             End If
 
         End If
+        End Using
 
     End Sub
 
@@ -504,7 +503,7 @@ Partial Public Class MappingWizardForm
     End Sub
 
     Private Sub LoadTargetUsers()
-        Dim loginForm As New ActivityDialogs.CredentialsDialog(True, False)
+        Using loginForm As New ActivityDialogs.CredentialsDialog(True, False)
 
         ' Cancel keeps the earlier destination settings and starts no process.
         If loginForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
@@ -514,6 +513,7 @@ Partial Public Class MappingWizardForm
             DestinationCredentials = loginForm.Credentials
             processStatusUpdater.StartProcess(Me, ResourceStrings.UserMap_TargetLoginProcess(), Nothing)
         End If
+        End Using
     End Sub
 
     Private Sub OnAddUserMappingClick(sender As Object, e As EventArgs)
@@ -552,7 +552,7 @@ Partial Public Class MappingWizardForm
             isUserModified = True
             IsLoading = True
         Catch ex As Exception
-
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         Finally
             DeselectAllItems(SourceUsersListView)
             DeselectAllItems(DestinationUsersListView)
@@ -683,7 +683,7 @@ Partial Public Class MappingWizardForm
             isDomainModified = True
             IsLoading = True
         Catch ex As Exception
-
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         Finally
             ' The flag is False only while both domain lists are reset, and it is set to True
             ' afterwards whatever it held before.
