@@ -10,7 +10,7 @@ Partial Public Class MappingWizardForm
     Private Sub OpenMappingEditor(ByVal strTitle As String, ByVal nodeIndex As Integer, Optional ByVal DisplayMessage As Boolean = True)
         Dim nodeAdded As TreeNode
         Try
-            If Not String.Equals(strTitle, ResourceStrings.NewTemplateName) Then
+            If nodeIndex = 0 OrElse Not String.Equals(strTitle, ResourceStrings.NewTemplateName) Then
                 Dim objResult As DialogResult
                 ' With DisplayMessage False, the confirmation is skipped and treated as Yes. The
                 ' edit path uses this.
@@ -19,9 +19,8 @@ Partial Public Class MappingWizardForm
                     Select Case nodeIndex
                         Case 0  'Column Mapping
                             Dim objTemplateFileName As ActivityDialogs.DestinationDialog = New ActivityDialogs.DestinationDialog
-                            ' The exact NewTemplateName title already exits at the outer check, so
-                            ' this dialog branch runs only for a title that matches
-                            ' NewTemplateName ignoring case but differs in case.
+                            ' This dialog branch runs for a title that matches NewTemplateName
+                            ' ignoring case.
                             If String.Equals(strTitle, ResourceStrings.NewTemplateName, StringComparison.InvariantCultureIgnoreCase) Then
                                 objTemplateFileName.Text = ResourceStrings.AddTemplateName
                                 If objTemplateFileName.ShowDialog(Me) = DialogResult.OK Then
@@ -73,10 +72,9 @@ Partial Public Class MappingWizardForm
                         Case 1  'Domain Mapping
                             If Me.DomainGridView.Rows.Count = 0 AndAlso Not CopyOnCreate Then
                                 MessageBox.Show(ResourceStrings.NoColumns1 & strTitle & ResourceStrings.NoColumns2, ResourceStrings.DomainsMapping, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                                ' Find matches node keys (Name), not Text. If no child of group 1
-                                ' has strTitle as its key, the (0) index throws and the outer
-                                ' Catch logs it.
-                                TemplateTreeView.SelectedNode = Me.TemplateTreeView.Nodes(1).Nodes.Find(strTitle, False)(0) : Exit Sub
+                                ' The child of group 1 whose text matches strTitle is reselected.
+                                ' If none matches, the selection is cleared.
+                                TemplateTreeView.SelectedNode = FindGroupChildByText(1, strTitle) : Exit Sub
                             Else
                                 ' The flag pair picks the mapping kind: (False, True) for domains,
                                 ' (True, False) for users, (False, False) for permissions. The
@@ -95,7 +93,7 @@ Partial Public Class MappingWizardForm
                         Case 2  'User Mapping
                             If Me.UserGridView.Rows.Count = 0 AndAlso Not CopyOnCreate Then
                                 MessageBox.Show(ResourceStrings.NoUserColumns1 & strTitle & ResourceStrings.NoColumns2, ResourceStrings.UsersMapping, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                                TemplateTreeView.SelectedNode = Me.TemplateTreeView.Nodes(2).Nodes.Find(strTitle, False)(0) : Exit Sub
+                                TemplateTreeView.SelectedNode = FindGroupChildByText(2, strTitle) : Exit Sub
                             Else
                                 permissionsSettings = Pelvera.DocKIT.Controls.PermissionsMappingSettings.GetInstance(strTitle, True, False)
                                 permissionsSettings.PermissionsMapping.UsersList.Clear()
@@ -108,7 +106,7 @@ Partial Public Class MappingWizardForm
                             If permissionsGridview.Rows.Count = 0 AndAlso Not CopyOnCreate Then
                                 MessageBox.Show(ResourceStrings.NoPermissionColumns1 & strTitle & ResourceStrings.NoColumns2, ResourceStrings.PermissionsMapping, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
-                                TemplateTreeView.SelectedNode = Me.TemplateTreeView.Nodes(3).Nodes.Find(strTitle, False)(0) : Exit Sub
+                                TemplateTreeView.SelectedNode = FindGroupChildByText(3, strTitle) : Exit Sub
                             Else
 
                                 'Code for permission mapping 
@@ -123,7 +121,7 @@ Partial Public Class MappingWizardForm
                         Case 4
                             If CharacterMappingControl1.GetMappingGrid().Rows.Count = 0 AndAlso Not CopyOnCreate Then
                                 MessageBox.Show(ResourceStrings.CharacterNoColumns1 & strTitle & ResourceStrings.NoColumns2, ResourceStrings.CharMaps, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                                TemplateTreeView.SelectedNode = Me.TemplateTreeView.Nodes(4).Nodes.Find(strTitle, False)(0) : Exit Sub
+                                TemplateTreeView.SelectedNode = FindGroupChildByText(4, strTitle) : Exit Sub
                             Else
 
                                 Try
@@ -161,6 +159,13 @@ Partial Public Class MappingWizardForm
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ExceptionTextAddTemplate, ResourceStrings.ExceptionSubjectAddNodeToTree, Ex.Message)
         End Try
     End Sub
+
+    Private Function FindGroupChildByText(ByVal groupIndex As Integer, ByVal strTitle As String) As TreeNode
+        For Each node As TreeNode In Me.TemplateTreeView.Nodes(groupIndex).Nodes
+            If node.Text.Trim() = strTitle.Trim() Then Return node
+        Next
+        Return Nothing
+    End Function
 
 #End Region
 
