@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Runtime.InteropServices
 Imports System.Xml
 Imports TaskWizard
 Imports Pelvera.Windows.Application.Logging
@@ -129,11 +130,13 @@ Public Class ReimportItemsForm
         Try
             statusUpdater.OnProcessStatusUpdate(ResourceStrings.LoadingItemsStatus())
             statusUpdater.MarqueeStyle = True
-            ' If this read fails, dtItems stays Nothing. The grid is still cleared below, then
-            ' dtItems.Rows throws and the error is only logged.
+            ' If this read fails, the error is logged, the user is told, and the grid is left
+            ' as it is.
             dtItems = MySub.GetReimportItem().GetItemsTable()
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource(), ResourceStrings.BindGridItemsLogMethod(), ResourceStrings.ReadItemsErrorMessage(), ex.Message)
+            MessageBox.Show(ResourceStrings.ReadItemsErrorMessage(), ResourceStrings.ReimportCaption(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         Finally
             statusUpdater.MarqueeStyle = False
         End Try
@@ -287,18 +290,35 @@ Public Class ReimportItemsForm
     ''' Generates the status icon shown in the grid.
     ''' </summary>
     ''' <returns>A icon Symbol</returns>
+    <DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     Private Function RendernoDataIcon() As Icon
         ' Scales the resource bitmap to the system small-icon size. It is built once in the
         ' constructor and shared by every row that shows an icon.
         Dim smallIconSize As Size = SystemInformation.SmallIconSize
-        Dim b As New Bitmap(smallIconSize.Width, smallIconSize.Height)
-        Using g As Graphics = Graphics.FromImage(b)
-            Dim img As Bitmap = My.Resources.ITAGNDA
-            g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            g.DrawImage(img, New Rectangle(Point.Empty, smallIconSize))
+        Dim resultIcon As Icon = Nothing
+        Using b As New Bitmap(smallIconSize.Width, smallIconSize.Height)
+            Using g As Graphics = Graphics.FromImage(b)
+                Dim img As Bitmap = My.Resources.ITAGNDA
+                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                g.DrawImage(img, New Rectangle(Point.Empty, smallIconSize))
+            End Using
+            Dim iconHandle As IntPtr = (b.GetHicon)
+            Try
+                Using tempIcon As Icon = Icon.FromHandle(iconHandle)
+                    resultIcon = CType(tempIcon.Clone(), Icon)
+                End Using
+            Finally
+                Try
+                    DestroyIcon(iconHandle)
+                Catch ex As DllNotFoundException
+                    ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+                Catch ex As EntryPointNotFoundException
+                End Try
+            End Try
         End Using
-        Dim iconHandle As IntPtr = (b.GetHicon)
-        Dim resultIcon As Icon = Icon.FromHandle(iconHandle)
         Return resultIcon
     End Function
 
