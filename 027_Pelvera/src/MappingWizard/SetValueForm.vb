@@ -208,13 +208,17 @@ Partial Public Class SetValueForm
                 ' Both Group and Display must match, because the same name can appear under more
                 ' than one group. When nothing matches, the stored source is shown as plain text
                 ' instead.
-                Dim ds As ItemDescriptor = Me._measureCollection.Where(Function(x) x.Group = Me._colSourceType And x.Display = Me._fileMetaData) _
+                Dim ds As ItemDescriptor = Me._measureCollection.Where(Function(x) x.Group = If(Me._colSourceType = ResourceStrings.ekh(), ResourceStrings.ejs(), Me._colSourceType) And x.Display = Me._fileMetaData) _
                                                         .Select(Function(y) y).FirstOrDefault
 
                 If ds Is Nothing Then
                     GCBSource.Text = Me._fileMetaData
                 Else
+                    ' The handler is detached while the selection is set from code, so a saved
+                    ' function does not open its formula dialog.
+                    RemoveHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                     GCBSource.SelectedItem = ds
+                    AddHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                 End If
 
                 txtDestination.Text = DirectCast(Me.viewConfig, MetadataMappingContracts.IColumnMappingHost).Destination
@@ -275,12 +279,12 @@ Partial Public Class SetValueForm
                 ModifyListView()
 
                 ' A source name not yet among the file property columns is recorded. An ekh source
-                ' that is not yet a function column goes there, and any other source is added to
+                ' that is not yet a function column goes there, and a source of any other type is added to
                 ' the file property columns.
                 If Not cltColumnManagerSettings.ColumnManager.FilePropertyColumns.Contains(Me._fileMetaData) Then
                     If selectedGroup = ResourceStrings.ekh() And Not cltColumnManagerSettings.ColumnManager.FunctionColumns.Contains(Me._fileMetaData) Then
                         cltColumnManagerSettings.ColumnManager.FunctionColumns.Add(Me._fileMetaData)
-                    Else
+                    ElseIf selectedGroup <> ResourceStrings.ekh() Then
                         cltColumnManagerSettings.ColumnManager.FilePropertyColumns.Add(Me._fileMetaData)
                     End If
                 End If
@@ -306,13 +310,17 @@ Partial Public Class SetValueForm
                 GCBSource.__nddc3de60da903d9d691de45c(ResourceStrings.ejv())
                 GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
 
-                Dim ds As ItemDescriptor = Me._measureCollection.Where(Function(x) x.Group = selectedGroup And x.Display = selectedDisplay) _
+                Dim ds As ItemDescriptor = Me._measureCollection.Where(Function(x) x.Group = If(selectedGroup = ResourceStrings.ekh(), ResourceStrings.ejs(), selectedGroup) And x.Display = selectedDisplay) _
                                                         .Select(Function(y) y).FirstOrDefault
 
                 If ds Is Nothing Then
                     GCBSource.Text = selectedDisplay
                 Else
+                    ' The handler is detached while the selection is set from code, so a saved
+                    ' function does not open its formula dialog.
+                    RemoveHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                     GCBSource.SelectedItem = ds
+                    AddHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                 End If
             End If
         Catch ex As Exception
