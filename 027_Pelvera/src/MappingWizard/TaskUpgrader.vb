@@ -626,7 +626,7 @@ Namespace MappingWizard
 				If CopyFolderTree(sourceV5TasksFolder, v6TasksFolder) Then
 					_ReportTable.Rows.Add(sourceTaskName, mappingName, destinationTaskName, destinationTaskName, ResourceStrings.UpgradationSuccessfullyCompleted(), ResourceStrings.UpgradationCompletedDetails())
 				Else
-					_ReportTable.Rows.Add(sourceTaskName, mappingName, destinationTaskName, destinationTaskName, ResourceStrings.UpgradationSuccessfullyCompleted(), ResourceStrings.UpgradationCompletedDetails())
+					_ReportTable.Rows.Add(sourceTaskName, mappingName, destinationTaskName, destinationTaskName, ResourceStrings.UpgradationFailed(), ResourceStrings.CustomMappingUpgradationFailed())
 				End If
 			Catch ex As Exception
 				_ReportTable.Rows.Add(sourceTaskName, mappingName, destinationTaskName, destinationTaskName, ResourceStrings.UpgradationFailed(), ex.Message)
