@@ -124,10 +124,10 @@ Friend Class ReportPageSet
             Me._connectionAccountPage.MarkDirty(True)
         ElseIf TypeOf page Is ImportMappingPage Then
             _documentOptionPage.MarkDirty(True)
-        Else
-            ' Any page other than a FillInFieldPage or ImportMappingPage lands here, including the
-            ' title, options and end pages, so nearly every change refreshes the server library
-            ' page.
+        ElseIf page Is _fileSize Then
+            ' Only the title and import source pages come before the server library page. The
+            ' title page (TitlePage) has no values and is no ReportData page, so it never reaches
+            ' this overload; only a change on the import source page refreshes it.
             _serverLibraryPage.MarkDirty(True)
         End If
     End Sub
