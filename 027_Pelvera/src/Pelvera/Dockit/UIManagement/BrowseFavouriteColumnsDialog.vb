@@ -52,12 +52,12 @@ Public Class BrowseFavouriteColumnsDialog
                     processStatusUpdater.OnProcessStatusUpdate("Saving favourite columns")
                     processStatusUpdater.MarqueeStyle = True
                     For Each li As ListViewItem In lbcolumns.CheckedItems
-                        ' Keys are trimmed item texts and values are always empty. A duplicate key
-                        ' throws, and the empty Catch then skips the remaining checked columns.
-                        _columnsList.Add(li.Text.Trim(), "")
+                        ' Keys are trimmed item texts and values are always empty. Repeated texts
+                        ' share one key, and any other error is shown by the Catch.
+                        _columnsList(li.Text.Trim()) = ""
                     Next
                 Catch ex As Exception
-
+                    Invoke(Function() MessageBox.Show(ex.Message, "Browse External Metadata File", MessageBoxButtons.OK, MessageBoxIcon.Error))
                 Finally
                     processStatusUpdater.MarqueeStyle = False
                 End Try
@@ -209,10 +209,11 @@ Public Class BrowseFavouriteColumnsDialog
     Private Sub cmdViewExtractedMetadata_Click(sender As System.Object, e As System.EventArgs) Handles cmdViewExtractedMetadata.Click
 
 
-        Dim metadataFormInstance As New Dialogs.ShowMetadataForm(True, True)
-        ' The count comes from the last extraction, even if it failed.
-        metadataFormInstance.RecordCount = _totalRecordCount
-        metadataFormInstance.ShowDialog()
+        Using metadataFormInstance As New Dialogs.ShowMetadataForm(True, True)
+            ' The count comes from the last extraction, even if it failed.
+            metadataFormInstance.RecordCount = _totalRecordCount
+            metadataFormInstance.ShowDialog()
+        End Using
         FindForm().Refresh()
     End Sub
     Private Sub cmdClear_Click(sender As System.Object, e As System.EventArgs) Handles cmdClear.Click
@@ -251,7 +252,7 @@ Public Class BrowseFavouriteColumnsDialog
 
         Try
 
-            strPath = IO.Path.Combine(TaskManager.TempFolderPath, DateTime.Now.ToString(_extension))
+            strPath = IO.Path.Combine(TaskManager.TempFolderPath, Guid.NewGuid().ToString())
             csvFileStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("Pelvera.Dockit.UIManagement.SampleExternalMetadataFile.csv")
             If csvFileStream IsNot Nothing Then
                 If System.IO.Directory.Exists(strPath) = False Then
@@ -294,7 +295,7 @@ Public Class BrowseFavouriteColumnsDialog
 
         Try
 
-            strDownloadPath = IO.Path.Combine(TaskManager.TempFolderPath, DateTime.Now.ToString(_extension))
+            strDownloadPath = IO.Path.Combine(TaskManager.TempFolderPath, Guid.NewGuid().ToString())
             excelFileStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("Pelvera.Dockit.UIManagement.SampleExternalMetadataFile.xlsx")
             If excelFileStream IsNot Nothing Then
                 If System.IO.Directory.Exists(strDownloadPath) = False Then
