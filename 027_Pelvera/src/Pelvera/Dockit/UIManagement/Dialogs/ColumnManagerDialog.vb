@@ -105,16 +105,15 @@ Public Class ColumnManagerDialog
 
         _colmnManagerSettings.ColumnManager.Columns.Clear()
         ' Contains is case-sensitive, so "Title" and "title" are both kept. Load ends every entry
-        ' with a line break, which yields an empty last line. The Contains check stores that empty
-        ' entry only once.
+        ' with a line break, which yields an empty last line. Empty lines are not stored.
         For Each columnS As String In RtxtSharePointColumns.Lines
-            If Not _colmnManagerSettings.ColumnManager.Columns.Contains(columnS) Then
+            If columnS <> "" AndAlso Not _colmnManagerSettings.ColumnManager.Columns.Contains(columnS) Then
                 _colmnManagerSettings.ColumnManager.Columns.Add(columnS)
             End If
         Next
         _colmnManagerSettings.ColumnManager.MetadataColumns.Clear()
         For Each columnM As String In RtxtMetadataColumns.Lines
-            If Not _colmnManagerSettings.ColumnManager.MetadataColumns.Contains(columnM) Then
+            If columnM <> "" AndAlso Not _colmnManagerSettings.ColumnManager.MetadataColumns.Contains(columnM) Then
                 _colmnManagerSettings.ColumnManager.MetadataColumns.Add(columnM)
             End If
         Next
