@@ -135,7 +135,7 @@ Public Class ImportConditionDialog
                                                Strings.BIRTHLOCATIONID, Strings.URL, Strings.MIMEID, Strings.FileId_Column, Strings.ViewURL, Strings.VERSIONCOMMENT, Strings.ID})
                 ' Only document rules fill this list, so Validate's number check never applies to
                 ' folder rules.
-                _numericFields.AddRange(New String() {Strings.ID, Strings.MajorVersion_Column, Strings.MINORVERSION, Strings.CHECKEDOUTUSERID, Strings.PARENTID, Strings.AUTHORID, Strings.COMPANYID, Strings.INFORMATIONOWNER, Strings.BIRTHLOCATIONID, Strings.MIMEID})
+                _numericFields.AddRange(New String() {Strings.ID, Strings.MajorVersion_Column, Strings.MINORVERSION, Strings.CHECKEDOUTUSERID, Strings.PARENTID, Strings.CREATORID, Strings.AUTHORID, Strings.OWNERID, Strings.CHECKEDOUTID, Strings.COMPANYID, Strings.INFORMATIONOWNER, Strings.BIRTHLOCATIONID, Strings.MIMEID})
             End If
 
         End If
@@ -523,8 +523,8 @@ Public Class ImportConditionDialog
                 Dim dateValue As Date = Date.MinValue
                 ' Any value that parses as a date is stored in the internal rule in the
                 ' DateFormatString_yyyyMMdd format, while the display keeps what the user typed.
-                ' This test runs before the field-name test below, so it applies to every field.
-                If Date.TryParse(ValueString, dateValue) Then
+                ' This test runs before the field-name test below and applies only to date fields.
+                If dateFields.Contains(fieldItem.FieldName.ToLower) AndAlso Date.TryParse(ValueString, dateValue) Then
                     Internalrule = strAndOr & Strings.SpaceBeforeField & fieldItem.ToString() & Strings.SpaceBeforeOperator & OperatorCombo.Text & Strings.SpaceQuote & dateValue.ToString(Strings.DateFormatString_yyyyMMdd) & Strings.Quote_Character
                     Displayrule = strAndOr & Strings.SpaceBeforeField & fieldItem.ToString() & Strings.SpaceBeforeOperator & OperatorCombo.Text & Strings.SpaceQuote & ValueString & Strings.Quote_Character
                 ElseIf fieldItem.FieldName = Strings.ID _
