@@ -115,17 +115,23 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                         processStatusUpdater.MarqueeStyle = True
 
                         Dim NC As NetworkCredential = Nothing
+                        Dim selectedIndex As Integer = CInt(Me.Invoke(Function() ProfileList.SelectedIndex))
+                        Dim profileName As String = CStr(Me.Invoke(Function() ProfileList.Text))
+                        Dim dcName As String = CStr(Me.Invoke(Function() txtDCName.Text))
                         ' Index 0 is always the empty entry that LoadProfiles inserts, so only a
                         ' real profile supplies a credential; otherwise the load runs under the
                         ' current Windows identity.
-                        If ProfileList.SelectedIndex > 0 Then
+                        If selectedIndex > 0 Then
 
-                            NC = CType(ProfileManagerBase.GetNetworkCredential(ProfileList.Text), NetworkCredential)
+                            NC = CType(ProfileManagerBase.GetNetworkCredential(profileName), NetworkCredential)
 
                         End If
-                        DisplayAllUsers(NC, txtDCName.Text)
+                        DisplayAllUsers(NC, dcName)
 
                     Catch ex As Exception
+                        Me.Invoke(Function() MessageBox.Show(ex.Message, TextFactory.txt_220, MessageBoxButtons.OK, MessageBoxIcon.Error))
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(TextFactory.txt_620, TextFactory.txt_320, ex.Message)
+                        DialogResult = DialogResult.None
                     Finally
 
                         ' Runs even when the load fails, so the status display never stays in
@@ -174,9 +180,13 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         ''' </summary>
         Public Sub DisplayAllUsers(ByVal Credential As NetworkCredential, ByVal dcName As String)
 
+            Dim sourcePrincipalContext As PrincipalContext = Nothing
+            Dim UserSearch As PrincipalSearcher = Nothing
+            Dim SourceUser As PrincipalSearchResult(Of Principal) = Nothing
+            Dim groupSearch As PrincipalSearcher = Nothing
+            Dim groups As PrincipalSearchResult(Of Principal) = Nothing
             Try
                 Dim NTFSAttributes As New NTFSAttributeReader
-                Dim sourcePrincipalContext As PrincipalContext = Nothing
                 Dim PathBuilder As String = String.Empty
                 Dim NetbiosDomainName As String = ""
 
@@ -203,11 +213,11 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                 Dim usrPrincipal As New UserPrincipal(sourcePrincipalContext)
                 Dim groupprincipal As New GroupPrincipal(sourcePrincipalContext)
 
-                Dim UserSearch As New PrincipalSearcher(usrPrincipal)
-                Dim SourceUser As PrincipalSearchResult(Of Principal) = UserSearch.FindAll()
+                UserSearch = New PrincipalSearcher(usrPrincipal)
+                SourceUser = UserSearch.FindAll()
 
-                Dim groupSearch As New PrincipalSearcher(groupprincipal)
-                Dim groups As PrincipalSearchResult(Of Principal) = groupSearch.FindAll()
+                groupSearch = New PrincipalSearcher(groupprincipal)
+                groups = groupSearch.FindAll()
 
                 For Each User As UserPrincipal In SourceUser
                     ' Cancellation is checked once per item, so entries added before the request
@@ -248,6 +258,12 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                 ' Keeps the dialog open after a failure so the user can correct the controller or
                 ' profile and retry.
                 DialogResult = DialogResult.None
+            Finally
+                If groups IsNot Nothing Then groups.Dispose()
+                If groupSearch IsNot Nothing Then groupSearch.Dispose()
+                If SourceUser IsNot Nothing Then SourceUser.Dispose()
+                If UserSearch IsNot Nothing Then UserSearch.Dispose()
+                If sourcePrincipalContext IsNot Nothing Then sourcePrincipalContext.Dispose()
             End Try
 
         End Sub
@@ -259,6 +275,9 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Dim DE As DirectoryEntry = Nothing
             Dim searchRoot As DirectoryEntry = Nothing
             Dim strSearchRoot As String = TextFactory.txt_303
+            Dim Directorysearch As DirectorySearcher = Nothing
+
+            Try
 
             ' Credentials are only passed when both are empty-checked as absent; otherwise the
             ' entries authenticate with Secure binding.
@@ -276,7 +295,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
 
             End If
 
-            Dim Directorysearch As New DirectorySearcher(searchRoot) With {.SearchScope = SearchScope.Subtree}
+            Directorysearch = New DirectorySearcher(searchRoot) With {.SearchScope = SearchScope.Subtree}
             Directorysearch.PropertiesToLoad.Add(TextFactory.txt_836)
             Directorysearch.Filter = String.Format(TextFactory.txt_462, dnsRoot)
 
@@ -289,6 +308,11 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             End If
 
             Return NetBiosDomain
+            Finally
+                If Directorysearch IsNot Nothing Then Directorysearch.Dispose()
+                If searchRoot IsNot Nothing Then searchRoot.Dispose()
+                If DE IsNot Nothing Then DE.Dispose()
+            End Try
         End Function
 
 
