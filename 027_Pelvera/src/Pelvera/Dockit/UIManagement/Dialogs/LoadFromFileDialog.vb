@@ -52,6 +52,7 @@ Partial Public Class LoadFromFileDialog
             End If
             ShowProcessStatusDialog(New Object() {txtFileName.Text, sheetName}, "")
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Resources.ErrorMessage, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
