@@ -295,6 +295,7 @@ Public Class MoveItemsDialog
     Private enableEndTask As New EnableEndTaskCallBack(AddressOf EnableEndTaskButton)
     Private Delegate Sub EnableEndTaskCallBack(ByVal bEnabled As Boolean)
     Private Delegate Sub ChangeProgressBarStyleCallBack(ByVal style As System.Windows.Forms.ProgressBarStyle)
+    Private Delegate Sub StatusUpdateCallBack(ByVal sender As Object, ByVal e As Pelvera.DocKIT.TaskRunnerStatusUpdateEventArgs)
 
     Public WriteOnly Property TaskRunnerEventSource() As Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource
         Set(ByVal Value As Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource)
@@ -314,6 +315,11 @@ Public Class MoveItemsDialog
 
     Private Sub eventSource_TaskRunnerStatusUpdate(ByVal sender As Object, ByVal e As Pelvera.DocKIT.TaskRunnerStatusUpdateEventArgs) Handles eventSource.TaskRunnerStatusUpdate
         Try
+            ' Raised from the move thread, so the update is marshalled to the form's thread.
+            If Me.InvokeRequired Then
+                Me.Invoke(New StatusUpdateCallBack(AddressOf eventSource_TaskRunnerStatusUpdate), New Object() {sender, e})
+                Return
+            End If
             ActionLabel.Text = e.ActionName
             ' ProgressBar.Value throws outside its range (0 to 100 by default). Errors here are
             ' swallowed so one bad update cannot end the move.
