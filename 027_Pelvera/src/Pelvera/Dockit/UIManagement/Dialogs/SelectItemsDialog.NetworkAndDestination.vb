@@ -187,7 +187,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                         End Try
                     Next
                 Else
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorSeverityLevel.Middle, DockitConstants.ErrorMessageTitle, DockitConstants.ConnectionerrorMessage, ConnectionFlag)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorSeverityLevel.Middle, DockitConstants.ErrorMessageTitle, DockitConstants.ConnectionerrorMessage, ErrorMesage)
 
                 End If
             Catch ex As Exception
@@ -461,7 +461,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                     DestinationTreeView.UserColumnCollection = m_TaskSettings.Site.Users.Columns
                     DestinationTreeView.SiteUrl = m_TaskSettings.Site.AdminCenterURL.Trim.TrimEnd("/"c)
                     DestinationTreeView.AdminCenterUrl = m_TaskSettings.Site.AdminCenterURL.Trim.TrimEnd("/"c)
-                    DestinationTreeView.WebApplicationName = (m_TaskSettings.Site.AdminCenterURL.ToLower.Replace("http://", "").Trim.TrimEnd("/"c))
+                    DestinationTreeView.WebApplicationName = (m_TaskSettings.Site.AdminCenterURL.ToLower.Replace("http://", "").Replace("https://", "").Trim.TrimEnd("/"c))
                 Else
                     DestinationTreeView.AdminCenterUrl = String.Empty
                     ' Without an admin centre, user columns left from an earlier load are cleared.
@@ -525,7 +525,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                     FileType = shfi.szTypeName.ToString
                 Catch ex1 As Exception
                     FileType = DockitConstants.UnknownFileFormat
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorSeverityLevel.Middle, DockitConstants.ErrorMesageGetFileType, ex.Message)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorSeverityLevel.Middle, DockitConstants.ErrorMesageGetFileType, ex1.Message)
                 End Try
 
             Finally
