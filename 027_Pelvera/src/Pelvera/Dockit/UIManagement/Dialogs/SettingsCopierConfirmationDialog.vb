@@ -44,7 +44,9 @@ Public Class SettingsCopierConfirmationDialog
         Me.InitializeComponent()
 
         ' Picks the 16x16 size of the system question icon.
-        QueryTypePictureBox.Image = New Icon(SystemIcons.Question, 16, 16).ToBitmap()
+        Using questionIcon As New Icon(SystemIcons.Question, 16, 16)
+            QueryTypePictureBox.Image = questionIcon.ToBitmap()
+        End Using
 
     End Sub
 
