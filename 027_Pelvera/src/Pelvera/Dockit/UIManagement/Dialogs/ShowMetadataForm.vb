@@ -289,9 +289,9 @@ Public Class ShowMetadataForm
                     ' page's columns, and only the rows are cleared.
                     If MetadataDataGridView.ColumnCount = 0 Then
                         For Each column As DataColumn In m_DataTable.Columns
-                            ' In items-to-import mode the logo source column and hidden columns
-                            ' are left out of the grid.
-                            If Not ItemsToImportMode OrElse (column.ColumnName <> DocumentConstants.COL_CONTENT_ITEM_LOGO_SRC And Not (column.ColumnMapping = MappingType.Hidden)) Then
+                            ' Hidden columns are left out of the grid, and in items-to-import mode
+                            ' the logo source column is left out too.
+                            If Not (column.ColumnMapping = MappingType.Hidden) AndAlso (Not ItemsToImportMode OrElse column.ColumnName <> DocumentConstants.COL_CONTENT_ITEM_LOGO_SRC) Then
                                 Me.AddColumn(MetadataDataGridView, column.ColumnName, column.Caption)
                             End If
                         Next
@@ -319,7 +319,8 @@ Public Class ShowMetadataForm
                         For index As Integer = 0 To _columnCount - 1 Step 1
                             If _
                                 Not m_DataTable.Columns(index).ColumnMapping =
-                                MappingType.Hidden Then
+                                MappingType.Hidden AndAlso
+                                Not (ItemsToImportMode AndAlso m_DataTable.Columns(index).ColumnName = DocumentConstants.COL_CONTENT_ITEM_LOGO_SRC) Then
                                 values(count) = sourceRow(index)
                                 count += 1
                             End If
@@ -337,6 +338,7 @@ Public Class ShowMetadataForm
                 Finally
                     ' Runs after success, error or cancel, so progress ends at 100 and the buttons
                     ' and counter are updated for the page as loaded.
+                    GridView.LockWindowUpdate(IntPtr.Zero)
                     processStatusUpdater.OnProcessStatusUpdate(STATUS_LOADING_VALUES, 100)
                     Me.Invoke(New GeneralMethodCallBack(AddressOf EnableNavigationButtons))
                 End Try
