@@ -96,7 +96,11 @@ Public Class FunctionBuilder
                 End If
             End If
         Catch ex As Exception
-
+            If Me.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                MessageBox.Show(ex.Message, bo.dvz, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2)
+                errorList.Clear()
+                e.Cancel = True
+            End If
         End Try
     End Sub
 
@@ -109,15 +113,27 @@ Public Class FunctionBuilder
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles QuestionImage.Click
-        Dim myFunctionMessage As New FunctionMessager
-        ' Shown modally with this form as owner, so the builder stays blocked until the help
-        ' dialog closes.
-        myFunctionMessage.ShowDialog(Me)
+        Using myFunctionMessage As New FunctionMessager
+            ' Shown modally with this form as owner, so the builder stays blocked until the help
+            ' dialog closes.
+            myFunctionMessage.ShowDialog(Me)
+        End Using
     End Sub
 
+    Private toolTipControl As ToolTip
+
     Private Sub QuestionImage_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles QuestionImage.MouseHover
-        Dim toolTipControl As New ToolTip
-        toolTipControl.SetToolTip(Me.QuestionImage, bo.dvy)
+        If toolTipControl Is Nothing Then
+            toolTipControl = New ToolTip
+            toolTipControl.SetToolTip(Me.QuestionImage, bo.dvy)
+        End If
+    End Sub
+
+    Private Sub FunctionWriter_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If toolTipControl IsNot Nothing Then
+            toolTipControl.Dispose()
+            toolTipControl = Nothing
+        End If
     End Sub
 
 #Region "Properites"
@@ -154,7 +170,7 @@ Public Class FunctionBuilder
     ''' </summary>
     Private oneParameterFormulaList As String() = New String() {bo.bti}
 
-    Private twoParameterFormulaList As String() = New String() {bo.bst, bo.bso, bo.bsy, bo.btd, bo.btz, bo.btt,
+    Private twoParameterFormulaList As String() = New String() {bo.bst, bo.bso, bo.bsy, bo.dtu, bo.btd, bo.dwa, bo.btz, bo.btt,
                                                                 bo.btn, bo.buf, bo.buq, bo.buw}
 
     Private threeParameterFormulaList As String() = New String() {bo.buj}
@@ -171,14 +187,14 @@ Public Class FunctionBuilder
     ''' entries must stay in step.
     ''' </summary>
     Private formulaList As String() = New String() {bo.btz, bo.btn, bo.bst,
-                                                    bo.bso, bo.dtu, bo.dwa, bo.btt,
+                                                    bo.bso, bo.bsy, bo.btd, bo.dtu, bo.dwa, bo.btt,
                                                     bo.bti, bo.buf, bo.buq, bo.buw,
                                                     bo.buj, bo.bvh, bo.bvc}
 
     ''' <summary>
     ''' Names whose second argument must be an Integer.
     ''' </summary>
-    Private secondIntegerList As String() = New String() {bo.bso, bo.bst, bo.bsy, bo.btd, bo.buw}
+    Private secondIntegerList As String() = New String() {bo.bso, bo.bst, bo.bsy, bo.dtu, bo.btd, bo.dwa, bo.buw}
 
     ''' <summary>
     ''' Names whose first argument goes through the date rule in CheckFormula.
@@ -278,8 +294,8 @@ Public Class FunctionBuilder
     ''' <remarks></remarks>
     Private Sub CheckBracket()
         Dim strFormula As String = String.Empty
-        ' This runs only when the counts of left and right brackets match, so the look-ahead below
-        ' always has a closing bracket somewhere after it.
+        ' This runs only when the counts of left and right brackets match. A left bracket may
+        ' still be the last token, so the look-ahead below checks the bound.
         If Me.IsBalancedBracketChecker(Me.Formula) Then
             For i As Integer = 0 To tokenList.Count - 1
                 If tokenList(i).Type = TextTokenType.Text Then
@@ -287,7 +303,7 @@ Public Class FunctionBuilder
                 ElseIf tokenList(i).Type = TextTokenType.LeftBracket Then
                     ' A left bracket followed directly by a right bracket is an empty call. The
                     ' Text gathered since the previous left bracket names it in the message.
-                    If tokenList(i + 1).Type = TextTokenType.RightBracket Then
+                    If i + 1 < tokenList.Count AndAlso tokenList(i + 1).Type = TextTokenType.RightBracket Then
                         If Not errorList.Contains(bo.dua + strFormula + bo.dub, StringComparer.InvariantCultureIgnoreCase) Then
                             errorList.Add(bo.dua + strFormula + bo.dub)
                         End If
@@ -326,9 +342,9 @@ Public Class FunctionBuilder
                             ' bracket or a comma. Another quote, a letter or a digit gets bo.dvt,
                             ' and anything else gets bo.dvs.
                             If startIndex Mod 2 = 0 Then
-                                ' The bound is Length - 1, so a closing quote in the last two
-                                ' positions is not examined.
-                                If i + 1 < formulaText.Length - 1 AndAlso
+                                ' The bound is Length, so a closing quote in the last position
+                                ' is not examined.
+                                If i + 1 < formulaText.Length AndAlso
                                         formulaText(i + 1) <> ")"c AndAlso formulaText(i + 1) <> ChrW(44) Then
                                     If formulaText(i + 1) = ChrW(34) Or Char.IsLetterOrDigit(formulaText(i + 1)) Then
                                         If Not errorList.Contains(bo.dvt, StringComparer.InvariantCultureIgnoreCase) Then
@@ -341,7 +357,7 @@ Public Class FunctionBuilder
                                     End If
                                 End If
                             Else
-                                If i - 1 > formulaText.Length - 1 AndAlso formulaText(i - 1) <> "("c AndAlso formulaText(i - 1) <> ChrW(44) Then
+                                If i - 1 >= 0 AndAlso formulaText(i - 1) <> "("c AndAlso formulaText(i - 1) <> ChrW(44) Then
                                     If Not errorList.Contains(bo.dvs, StringComparer.InvariantCultureIgnoreCase) Then
                                         errorList.Add(bo.dvs)
                                     End If
@@ -541,7 +557,7 @@ Public Class FunctionBuilder
                                 If formulaName = bo.btn Or formulaName = bo.btz Or formulaName = bo.btt Or formulaName = bo.buf Then
                                     If Not firstPara.Contains(bo.duc) AndAlso Not firstPara.Contains(bo.dud) _
                                         AndAlso Not DateTime.TryParse(firstPara, dateValue) _
-                                        AndAlso (Not firstPara = bo.due) AndAlso (firstPara = bo.dtw) AndAlso
+                                        AndAlso (Not firstPara = bo.due) AndAlso (Not firstPara = bo.dtw) AndAlso
                                             Not errorList.Contains(bo.duf + firstPara + bo.dug + formulaName + bo.duh, StringComparer.InvariantCultureIgnoreCase) Then
 
                                         errorList.Add(bo.duf + firstPara + bo.dug + formulaName + bo.duh)
@@ -705,7 +721,6 @@ Public Class FunctionBuilder
                     End Try
                 Else
                     ' Names that are in formulaList but in none of the arity lists end here.
-                    ' bo.dtu and bo.dwa are two such names.
                     If Not errorList.Contains(bo.dvr, StringComparer.InvariantCultureIgnoreCase) Then
                         errorList.Add(bo.dvr)
                     End If
