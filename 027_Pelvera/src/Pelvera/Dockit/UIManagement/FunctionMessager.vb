@@ -220,7 +220,7 @@ Public Class FunctionMessager
                 _syntax = Languages.Strings.FUNCTION_DETAILS_DATECAL
                 _secondParameter = Languages.Strings.FUNCTION_DETAILS_OPERATION
                 _thirdParameter = Languages.Strings.FUNCTION_DETAILS_DATEADD_VALUE_OUTERNAL_OPERATION
-                _fourthParameter = Languages.Strings.FUNCTION_DETAILS_DATEADD_VALUE_OUTERNAL_OPERATION
+                _fourthParameter = Languages.Strings.FUNCTION_DETAILS_TODATE_OR_NOW
                 _description = Languages.Strings.FUNCTION_DETAILS_DATECAL_DESCRIPTION
                 _example = Languages.Strings.FUNCTION_DETAILS_DATECAL_EXAMPLE
                 _result = Languages.Strings.FUNCTION_DETAILS_DATECAL_RESULT
