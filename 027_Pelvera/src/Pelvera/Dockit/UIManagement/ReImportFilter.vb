@@ -7,6 +7,7 @@ Imports Pelvera.Dockit.UIManagement
 Imports Pelvera.Dockit.UIManagement.Dialogs
 Imports System.Threading
 Imports System.Linq
+Imports System.Runtime.InteropServices
 
 Namespace Pelvera.Dockit.UIManagement
 
@@ -265,8 +266,9 @@ Public Class ReImportFilter
     End Sub
 
     Private Sub ShowSelectFailedItemsDialog(ByVal selectedSourceIndex As String, ByVal sourcePath As String, ByVal destinationPath As String, ByVal completed As String, ByVal errors As String, ByVal uncomplete As String)
-        Dim dialog As New SelectFailedItemsDialog(_taskType, _taskSettings, selectedSourceIndex, sourcePath, destinationPath, completed, errors, uncomplete)
-        dialog.ShowDialog()
+        Using dialog As New SelectFailedItemsDialog(_taskType, _taskSettings, selectedSourceIndex, sourcePath, destinationPath, completed, errors, uncomplete)
+            dialog.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>
@@ -325,8 +327,28 @@ Public Class ReImportFilter
             g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
             g.DrawImage(largeIcon_Bitmap, New Rectangle(Point.Empty, sz))
         End Using
-        Return Drawing.Icon.FromHandle(smallIcon_Bitmap.GetHicon())
+        Dim hIcon As IntPtr = smallIcon_Bitmap.GetHicon()
+        smallIcon_Bitmap.Dispose()
+        Return Drawing.Icon.FromHandle(hIcon)
     End Function
+
+    <DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
+    Private Sub ReImportFilter_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If _icon IsNot Nothing Then
+            Dim hIcon As IntPtr = _icon.Handle
+            _icon.Dispose()
+            Try
+                DestroyIcon(hIcon)
+            Catch ex As DllNotFoundException
+                ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+            Catch ex As EntryPointNotFoundException
+            End Try
+            _icon = Nothing
+        End If
+    End Sub
 
     ''' <summary>
     ''' Cell 3 is the view-icon cell. A Nothing NullValue shows a blank cell instead of the image
