@@ -69,8 +69,8 @@ Partial Public Class TaskActivityViewer
                         Dim siteConnected As Boolean = siteReportXml.Attribute(UIMessages.ConnectedDashedName).Value
                         Dim siteCreated As Integer = siteReportXml.Attribute(UIMessages.CreatedDashedName).Value
                         Dim docLibraryExist As Boolean = siteReportXml.Attribute(UIMessages.ExisitingDashedName).Value
-                        Dim requiredName As String = IIf(siteReportXml.Attribute(UIMessages.DashedRequiredName) Is DBNull.Value, "", siteReportXml.Attribute(UIMessages.DashedRequiredName).Value)
-                        Dim actualName As String = IIf(siteReportXml.Attribute(UIMessages.DashedActualName) Is DBNull.Value, "", siteReportXml.Attribute(UIMessages.DashedActualName).Value)
+                        Dim requiredName As String = If(siteReportXml.Attribute(UIMessages.DashedRequiredName) Is Nothing, "", siteReportXml.Attribute(UIMessages.DashedRequiredName).Value)
+                        Dim actualName As String = If(siteReportXml.Attribute(UIMessages.DashedActualName) Is Nothing, "", siteReportXml.Attribute(UIMessages.DashedActualName).Value)
                         ' True only when requiredName equals RequiredNameNotSet. It chooses the
                         ' "not attempted" and "not connected" texts; otherwise those cells stay
                         ' blank.
@@ -170,7 +170,7 @@ Partial Public Class TaskActivityViewer
                         AddRow(results, New Object() {"", FileDivision, itemElement.Attribute(FilesPerFolderCaption).Value})
                         Dim listElement As IEnumerable(Of XElement) = itemElement.Elements()
 
-                        Dim contentTypeElement As IEnumerable(Of XElement) = listElement.Where(Function(contentTypeName As XElement) Object.Equals(contentTypeName, SelectContentTypeCaption))
+                        Dim contentTypeElement As IEnumerable(Of XElement) = listElement.Where(Function(contentTypeName As XElement) String.Equals(contentTypeName.Name.ToString(), SelectContentTypeCaption))
                         If contentTypeElement.Count > 0 Then
                             AddRow(results, New Object() {ContentTypeCaption, ItemsNamingCaption})
                             ' The suffix goes only on the first content type name and is cleared
@@ -181,7 +181,7 @@ Partial Public Class TaskActivityViewer
                                 emapisedContentTypeName = ""
                             Next
                         End If
-                        Dim metaDataElement As IEnumerable(Of XElement) = listElement.Where(Function(metadataColumnName As XElement) Object.Equals(metadataColumnName, SelectBetweenColumns))
+                        Dim metaDataElement As IEnumerable(Of XElement) = listElement.Where(Function(metadataColumnName As XElement) String.Equals(metadataColumnName.Name.ToString(), SelectBetweenColumns))
                         If metaDataElement.Count > 0 Then
                             AddRow(results, New Object() {SourceFieldCaption, SelectedContentType, DestinationcontentTypeCaption})
                             Dim vauetoCopy As Boolean = False
