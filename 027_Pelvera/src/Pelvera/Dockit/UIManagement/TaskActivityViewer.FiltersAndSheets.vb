@@ -337,12 +337,12 @@ Namespace Pelvera.Dockit.UIManagement
             Dim dataGridViewRow As DataGridViewRow = New DataGridViewRow()
             dataGridViewRow.CreateCells(contentGridView, values)
             dataGridViewRow.DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
-            ' The row Tag keeps linkColumnIndex, but the link styling below always goes to cell 2.
+            ' The row Tag keeps linkColumnIndex, and the link styling below goes to that cell.
             dataGridViewRow.Tag = linkColumnIndex
 
             If open Then
-                dataGridViewRow.Cells(2).Style.Font = New Font(contentGridView.DefaultCellStyle.Font, FontStyle.Underline)
-                dataGridViewRow.Cells(2).Style.ForeColor = Color.Blue
+                dataGridViewRow.Cells(linkColumnIndex).Style.Font = New Font(contentGridView.DefaultCellStyle.Font, FontStyle.Underline)
+                dataGridViewRow.Cells(linkColumnIndex).Style.ForeColor = Color.Blue
             End If
 
             contentGridView.Invoke(New AddGridViewRowCallBack(AddressOf contentGridView.Rows.Add), dataGridViewRow)
