@@ -136,8 +136,8 @@ Public Class TaskActivityViewerTests
             window.ShowDialog()
         End Using
 
-        ' The summary page is never created by the viewer's constructor (first commit): no tab for it.
-        Assert.Equal({"constTaskStatistics", "constErrored", "constConflict", "constTaskSettings", "constResolutionTips"}, tabs)
+        ' The viewer's pages in its constructor's order, the summary page second.
+        Assert.Equal({"constTaskStatistics", "constSummary", "constErrored", "constConflict", "constTaskSettings", "constResolutionTips"}, tabs)
         ' Status | objects | files | versions | locations: the two files imported into the one library, then the sources' totals.
         Assert.Equal({"Imported|2|2||1", "Errors|0|0||0", "Ignored|0|0||0", "Total|2|2||1"}, statistics.ToArray())
         ' Save writes the task result sheet (the run leaves no task-result XML: its fetch error row).
@@ -179,7 +179,7 @@ Public Class TaskActivityViewerTests
                     Dim pages As TabControl = CType(window.Controls.Find("TaskActivityPageContainer", True)(0), TabControl)
                     If ticks = 2 Then
                         ' The detailed page loads when its tab is chosen.
-                        pages.SelectedIndex = 2
+                        pages.SelectedIndex = 3
                         Return
                     End If
                     Dim rows As List(Of String) = RowTexts(AllGrids(pages.SelectedTab).First())

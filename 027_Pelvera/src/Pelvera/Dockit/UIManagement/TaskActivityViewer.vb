@@ -176,6 +176,9 @@ Namespace Pelvera.Dockit.UIManagement
             CType(_taskStatisticsView, Pelvera.DocKIT.Controls.IActivityPageView).Description = Dialogs.constTaskStatisticsDescription
             _taskStatisticsView.BannerText = Dialogs.constTaskStatisticsBannerText
 
+            'Summary tab
+            _summaryActivityView = New AdvancedActivityPageView(Dialogs.constSummary)
+
             _infoIcon = ResizeIcon()
             'detailed filters
             _detailedActivityView = New FilterableActivityPageView(Dialogs.constConflict, taskType)
@@ -317,6 +320,7 @@ Namespace Pelvera.Dockit.UIManagement
                     txtTaskStatisticsOutputGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
 
                     txtTaskStatisticsOutputGridView.BackgroundColor = Color.FromKnownColor(KnownColor.Window)
+                    GridView.LockWindowUpdate(IntPtr.Zero)
                 Case Dialogs.constSummary
                     'Load task summery
                     Dim txtTaskSummaryOutputGridView As DataGridView = CType(_summaryActivityView.ContentView,  _
