@@ -118,10 +118,11 @@ Public Class TaskUpgrader
                                 UpgradeTask_UpdateOption(sourceTaskName, destinationTaskName, tasktype, oldtasksettingsupdate, mappingtemplateavailable)
                             End If
                         Catch ex As Exception
-                            ' The error is logged and not rethrown, so the report row added after
-                            ' this block still records success, with tasktype holding its last
+                            ' The error is logged and rethrown, so the task is reported as a
+                            ' failure, with tasktype holding its last
                             ' assigned value.
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.LOG_DMS_TASK_UPGRADER_TITLE, Constants.LOG_DMS_TASK_UPGRADER_READ_OLD_SETTINGS_EXCEPTION_MESSAGE, source_engine_taskname, ex.Message)
+                            Throw
                         Finally
                             oldtasksettingsupdate = Nothing
                         End Try
@@ -132,6 +133,7 @@ Public Class TaskUpgrader
 
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.LOG_DMS_TASK_UPGRADER_TITLE, Constants.LOG_DMS_TASK_UPGRADER_READ_OLD_SETTINGS_EXCEPTION_MESSAGE, source_engine_taskname, ex.Message)
+                    Throw
                 End Try
             End If
 
@@ -187,10 +189,12 @@ Public Class TaskUpgrader
             newImporttask.MappingMetadata.MetadataOption = settings.Metadata.MetadataOption
             newImporttask.MappingMetadata.DateFormat = settings.Metadata.DateFormat
             newImporttask.MappingMetadata.TimeFormat = settings.Metadata.TimeFormat
-            ' A stored size of 0 becomes 30 * 1024 = 30720 KB. Any other stored size is not
-            ' copied, so the new task keeps its own default for it.
+            ' A stored size of 0 becomes 30 * 1024 = 30720 KB. Any other stored size is
+            ' copied as it is.
             If settings.FileOptions.BufferingMaxSizeKB = 0 Then
                 newImporttask.FileOptions.BufferingMaxSizeKB = 30 * 1024
+            Else
+                newImporttask.FileOptions.BufferingMaxSizeKB = settings.FileOptions.BufferingMaxSizeKB
             End If
 
             newImporttask.FileOptions.AllowWriteStreamBuffering = settings.FileOptions.AllowWriteStreamBuffering
@@ -669,9 +673,9 @@ Public Class TaskUpgrader
             Dim sourceTaskSettingsConfigFolder As String = sourcetasksPath & TEMPLATES
             Dim currentTaskSettingsConfigFolder As String = TaskManager.ConfigFolderPath
 
-            ' As in UpgradeTask, copying is skipped when the source tasks folder is the current
-            ' one, and only top-level files are copied.
-            If Directory.Exists(sourcetaskSettingsFolder) And String.Equals(sourcetasksettingspath, TaskManager.TasksFolderPath, StringComparison.InvariantCultureIgnoreCase) = False Then
+            ' Copying is skipped when the source task folder is the destination task folder,
+            ' and only top-level files are copied.
+            If Directory.Exists(sourcetaskSettingsFolder) And String.Equals(sourcetaskSettingsFolder, currenttaskFolderPath, StringComparison.InvariantCultureIgnoreCase) = False Then
                 Dim currentfolder = currenttaskFolderPath
                 If (Not Directory.Exists(currentfolder)) Then
                     Directory.CreateDirectory(currentfolder)
@@ -735,7 +739,7 @@ Public Class TaskUpgrader
 
                 _activityErrorsTable.Rows.Add(New String() {sourceTaskName, tasktype, destinationTaskName, destinationTaskName, Constants.DMS_ACTIVITY_ERRORS_STATUS_SUCCESS, Constants.DMS_ACTIVITY_ERRORS_STATUS_MESSAGE})
             Else
-                _activityErrorsTable.Rows.Add(New String() {sourceTaskName, tasktype, destinationTaskName, destinationTaskName, Constants.DMS_ACTIVITY_ERRORS_STATUS_SUCCESS, Constants.DMS_ACTIVITY_ERRORS_STATUS_MESSAGE})
+                _activityErrorsTable.Rows.Add(New String() {sourceTaskName, tasktype, destinationTaskName, destinationTaskName, Constants.DMS_ACTIVITY_ERRORS_STATUS_FAILURE, String.Empty})
             End If
 
         Catch ex As Exception
@@ -786,8 +790,9 @@ Public Class TaskUpgrader
             End If
             Return True
         Catch ex As Exception
-            ' No log entry is written, and files copied before the error stay in the target
+            ' The error is logged, and files copied before the error stay in the target
             ' folder.
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(LOG_DMS_ACTIVITY_TITLE, LOG_DMS_ACTIVITY_TASK_UPGRADER_READ_SETTINGS_EXCEPTION_MESSAGE, ex.Message)
             Return False
         End Try
     End Function
