@@ -129,7 +129,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                             SetStepLoadState(dialogs.StepSelectItems, False)
                             SetStepLoadState(dialogs.StepSettings, False)
                             Exit Select
-                        Case dialogs.StepSelectedSource
+                        Case dialogs.StepSelectItems
                             If _taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration Then
                                 RemoveStep(dialogs.StepCustomizeListDescriptor)
                             Else
