@@ -128,9 +128,14 @@ Partial Public Class ColumnMappingPage
             ' Stored content types are applied only after binding, so SelectedItem can resolve
             ' against the bound items.
             LoadContentTypes()
-            ' FindString matches by prefix, without case, and returns -1 when nothing matches,
-            ' which leaves no template selected.
-            columnMappingCombo.SelectedIndex = columnMappingCombo.FindString(m_TaskSettings.MappingMetadata.TemplateName)
+            ' FindStringExact matches the whole name, without case, and returns -1 when nothing matches,
+            ' which leaves no template selected. With no stored name, FindString selects the first
+            ' entry, the new-template one.
+            If String.IsNullOrEmpty(m_TaskSettings.MappingMetadata.TemplateName) Then
+                columnMappingCombo.SelectedIndex = columnMappingCombo.FindString(m_TaskSettings.MappingMetadata.TemplateName)
+            Else
+                columnMappingCombo.SelectedIndex = columnMappingCombo.FindStringExact(m_TaskSettings.MappingMetadata.TemplateName)
+            End If
         Catch objException As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorCode, LoadColumnMappingErrorCode, objException.Message)
         Finally
