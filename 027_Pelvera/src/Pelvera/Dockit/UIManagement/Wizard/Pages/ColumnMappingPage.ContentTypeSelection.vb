@@ -45,7 +45,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                                 ' in place.
                                 If Not String.Equals(currentColumn.Display, Dialogs.Resources.ComboIndex.FormulaItem, StringComparison.InvariantCultureIgnoreCase) Then
                                     Dim objnewFormulaColumn = From newFormulaColumn In _columnCollection _
-                                 Where newFormulaColumn.Display = objFormulaBuilder.Formula _
+                                 Where newFormulaColumn.Display = objFormulaBuilder.Formula.TrimStart("=") _
                                  Select newFormulaColumn
                                     If objnewFormulaColumn.Count > 0 Then
                                         selectedColumn = objnewFormulaColumn.FirstOrDefault()
@@ -60,7 +60,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                                     End If
                                 Else
                                     Dim objnewFormulaColumn = From newFormulaColumn In _columnCollection _
-                                  Where newFormulaColumn.Display = objFormulaBuilder.Formula _
+                                  Where newFormulaColumn.Display = objFormulaBuilder.Formula.TrimStart("=") _
                                   Select newFormulaColumn
                                     If objnewFormulaColumn.Count > 0 Then
                                         selectedColumn = objnewFormulaColumn.FirstOrDefault()
@@ -147,7 +147,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                             If objFormulaBuilder.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                                 If Not String.Equals(currentColumn.Display, Dialogs.Resources.ComboIndex.FormulaItem, StringComparison.InvariantCultureIgnoreCase) Then
                                     Dim objnewFormulaColumn = From newFormulaColumn In _columnCollection _
-                                     Where newFormulaColumn.Display = objFormulaBuilder.Formula _
+                                     Where newFormulaColumn.Display = objFormulaBuilder.Formula.TrimStart("=") _
                                      Select newFormulaColumn
                                     If objnewFormulaColumn.Count > 0 Then
                                         selectedColumn = objnewFormulaColumn.FirstOrDefault()
@@ -158,7 +158,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                                     End If
                                 Else
                                     Dim objnewFormulaColumn = From newFormulaColumn In _columnCollection _
-                                     Where newFormulaColumn.Display = objFormulaBuilder.Formula _
+                                     Where newFormulaColumn.Display = objFormulaBuilder.Formula.TrimStart("=") _
                                      Select newFormulaColumn
                                     If objnewFormulaColumn.Count > 0 Then
                                         selectedColumn = objnewFormulaColumn.FirstOrDefault()
