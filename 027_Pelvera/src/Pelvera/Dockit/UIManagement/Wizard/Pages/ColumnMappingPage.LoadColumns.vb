@@ -221,13 +221,13 @@ Partial Public Class ColumnMappingPage
                             ' that are still empty.
                             If String.IsNullOrEmpty(m_TaskSettings.DocumentContentType.Source) Then
                                 m_TaskSettings.DocumentContentType.Source = _mappingSettings.MetadataSettings.FileContentType
-                                m_TaskSettings.DocumentContentType.SourceType = GetDefaultValues(_mappingSettings.MetadataSettings.FileContentType, 3)
+                                m_TaskSettings.DocumentContentType.SourceType = GetDefaultValues(MetadataContentTypeOptions.UseSpecificContentType, 3)
                             End If
                         End If
                         If Not String.IsNullOrEmpty(_mappingSettings.MetadataSettings.FolderContentType) Then
                             If String.IsNullOrEmpty(m_TaskSettings.FolderContentType.Source) Then
                                 m_TaskSettings.FolderContentType.Source = _mappingSettings.MetadataSettings.FolderContentType
-                                m_TaskSettings.FolderContentType.SourceType = GetDefaultValues(_mappingSettings.MetadataSettings.FolderContentType, 3)
+                                m_TaskSettings.FolderContentType.SourceType = GetDefaultValues(MetadataContentTypeOptions.UseSpecificContentType, 3)
                             End If
                         End If
                     Catch ex As Exception
