@@ -84,7 +84,7 @@ Partial Public Class ColumnMappingPage
                     ' comboMap holds combo entries with no matching folder on disk; the query is
                     ' lazy and runs here, after the AddRange above.
                     If comboMap IsNot Nothing Then
-                        For Each templatevalue As String In comboMap
+                        For Each templatevalue As String In comboMap.ToArray()
                             ' The create-new entry has no folder but must stay in the list.
                             If Not templatevalue = CaptionResources.CreateNewItem() Then
                                 columnMappingCombo.Items.Remove(templatevalue)
@@ -230,15 +230,14 @@ Partial Public Class ColumnMappingPage
                     If Not ValidateControls() Then
                         Return
                     End If
-                    ' Saving under an existing name keeps a single combo entry.
-                    If Not columnMappingCombo.Items.Contains(destinationName) Then
-                        columnMappingCombo.Items.Add(destinationName)
-                    End If
-
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
                     'Saving the Template file.
                     SaveColumnMappingTemplate(destinationName)
+                    ' Saving under an existing name keeps a single combo entry.
+                    If Not columnMappingCombo.Items.Contains(destinationName) Then
+                        columnMappingCombo.Items.Add(destinationName)
+                    End If
                     MessageBox.Show(CaptionResources.MsColumnMappingSuccess & destinationName & CaptionResources.msgApplystategy, CaptionResources.lbl_information_caption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
@@ -246,6 +245,8 @@ Partial Public Class ColumnMappingPage
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(CaptionResources.lnk_Save_As_Caption, CaptionResources.MsgErrorColumnMapping, ex.Message)
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+            MessageBox.Show(CaptionResources.MsgErrorColumnMapping, CaptionResources.dlg_error_caption, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             ' Runs in Finally, so the page is marked dirty even when the dialog is cancelled or

@@ -254,6 +254,7 @@ Partial Public Class ColumnMappingPage
             _mappingSettings.Save()
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(UIConstants.COLUMNMAPPINGPAGE_SAVECOLUMNTEMPLATE, UIConstants.SAVECOLUMNTEMPLATE_CATEGORY3, ex.Message)
+            Throw
         End Try
     End Sub
     Private Sub AssignColumnMappingValue(ByVal name As String, ByVal value As String, ByVal alternate As String, ByVal type As String, ByVal isDefaultColumn As Boolean)
