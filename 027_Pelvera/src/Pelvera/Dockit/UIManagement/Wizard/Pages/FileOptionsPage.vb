@@ -111,6 +111,19 @@ Public Class FileOptionsPage
         If _taskSettings.TaskType = Strings.Taskbase Then
             _taskSettings.FileOptions.Option = _
                 FileOptions.ExistingFileSettingsOptions.Newversion
+            CreateNewVersionRadioButton.Checked = True
+            ' The checked-out choice is shown from the settings, as for a stored Newversion, so Save
+            ' keeps it.
+            If Not _taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration Then
+                Select Case _taskSettings.FileOptions.UserCheckedOutAction
+                    Case FileOptions.CheckedOutUserOptions.LeaveAsis
+                        CULeaveAsIsOption.Checked = True
+                    Case FileOptions.CheckedOutUserOptions.OverwriteCheckOut
+                        CUOverwriteOption.Checked = True
+                    Case FileOptions.CheckedOutUserOptions.CheckInAfterMigration
+                        CUCheckinOption.Checked = True
+                End Select
+            End If
             FileOptionsPanel.Visible = False
             CheckedOutFillerPanel.Visible = False
             SupressVersionCheckbox.Visible = True
@@ -264,7 +277,7 @@ Public Class FileOptionsPage
     End Sub
 
     Private Sub FileOptions_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DonotOverwriteFileRadioButton.CheckedChanged, OverwriteFileRadioButton.CheckedChanged, CreateNewFileRadioButton.CheckedChanged, CreateNewVersionRadioButton.CheckedChanged
-        CheckedOutOptionsPanel.Enabled = CreateNewVersionRadioButton.Checked
+        CheckedOutOptionsPanel.Enabled = CreateNewVersionRadioButton.Checked And Not _taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration
         ' The check-out choices stay disabled under incremental migration, even with "new version"
         ' selected.
         CurrentUserCheckedOutGroupBox.Enabled = CreateNewVersionRadioButton.Checked And Not _taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration
