@@ -265,6 +265,7 @@ Partial Public Class FilterConditionsPage
                 FileRuleListBox.Visible = False
                 tbItemQuery.Text = dialog.Query
             End If
+            dialog.Dispose()
         Else
             ' The dialog receives the live item collection, including any marker item at index 0.
             Dim rules As ListBox.ObjectCollection = FileRuleListBox.Items
@@ -291,6 +292,7 @@ Partial Public Class FilterConditionsPage
             Else
                 ' On cancel, the list is rebuilt from the stored settings, which drops anything
                 ' the dialog may have changed in the shared collection.
+                FileRuleListBox.Items.Clear()
                 LoadFileRules(_fileMetadataRuleSettings.Rules.Rules(), _fileMetadataRuleSettings.Rules.DisplayRules())
             End If
         End If
@@ -310,6 +312,7 @@ Partial Public Class FilterConditionsPage
                 FolderRuleListBox.Visible = False
                 tbFolderQuery.Text = dialog.Query
             End If
+            dialog.Dispose()
         Else
 
             ' In folder mode the dialog also edits ApplyForAll and Level. These are held in fields
@@ -337,6 +340,7 @@ Partial Public Class FilterConditionsPage
                     LoadFolderRules(_folderMetadataRuleSettings.Rules.Rules(), _folderMetadataRuleSettings.Rules.DisplayRules())
                 End If
             Else
+                FolderRuleListBox.Items.Clear()
                 LoadFolderRules(_folderMetadataRuleSettings.Rules.Rules(), _folderMetadataRuleSettings.Rules.DisplayRules())
             End If
 
@@ -393,16 +397,18 @@ Partial Public Class FilterConditionsPage
             If e.Index = 0 AndAlso String.Equals(listBoxObj.Items(e.Index).ToString, bo.bhe, StringComparison.InvariantCultureIgnoreCase) Then
                 e.DrawBackground()
                 With e.Graphics
-                    .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                    .DrawString(listBoxObj.Items(e.Index).ToString(), New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New Point(e.Bounds.X, e.Bounds.Y))
+                    .FillRectangle(Brushes.White, e.Bounds)
+                    Using boldFont As New Font(e.Font, FontStyle.Bold)
+                        .DrawString(listBoxObj.Items(e.Index).ToString(), boldFont, Brushes.Red, New Point(e.Bounds.X, e.Bounds.Y))
+                    End Using
                 End With
 
                 e.DrawFocusRectangle()
             Else
                 e.DrawBackground()
                 With e.Graphics
-                    .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                    .DrawString(listBoxObj.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New Point(e.Bounds.X, e.Bounds.Y))
+                    .FillRectangle(Brushes.White, e.Bounds)
+                    .DrawString(listBoxObj.Items(e.Index).ToString(), e.Font, Brushes.Black, New Point(e.Bounds.X, e.Bounds.Y))
                 End With
 
                 e.DrawFocusRectangle()
@@ -416,16 +422,18 @@ Partial Public Class FilterConditionsPage
             If e.Index = 0 AndAlso String.Equals(listBoxObj.Items(e.Index).ToString, bo.bhe, StringComparison.InvariantCultureIgnoreCase) Then
                 e.DrawBackground()
                 With e.Graphics
-                    .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                    .DrawString(listBoxObj.Items(e.Index).ToString(), New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New Point(e.Bounds.X, e.Bounds.Y))
+                    .FillRectangle(Brushes.White, e.Bounds)
+                    Using boldFont As New Font(e.Font, FontStyle.Bold)
+                        .DrawString(listBoxObj.Items(e.Index).ToString(), boldFont, Brushes.Red, New Point(e.Bounds.X, e.Bounds.Y))
+                    End Using
                 End With
 
                 e.DrawFocusRectangle()
             Else
                 e.DrawBackground()
                 With e.Graphics
-                    .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                    .DrawString(listBoxObj.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New Point(e.Bounds.X, e.Bounds.Y))
+                    .FillRectangle(Brushes.White, e.Bounds)
+                    .DrawString(listBoxObj.Items(e.Index).ToString(), e.Font, Brushes.Black, New Point(e.Bounds.X, e.Bounds.Y))
                 End With
 
                 e.DrawFocusRectangle()
