@@ -701,7 +701,7 @@ Public Class MappingLoadPage
                 End If
                 Me.cmdClear.Enabled = True
                 Me.cmdViewExtractedMetadata.Enabled = Me._extractionCompleted
-                Me.UseBatchFileAsMetadataCheckBox.Checked = False
+                Me.UseBatchFileAsMetadataCheckBox.Checked = (m_TaskSettings.BatchFile.BatchFileName = Me.txtFileName.Text)
                 Me.DateFormatPanel.Enabled = Me._extractionCompleted
                 ClearError(Me.txtFileName)
             End If
@@ -756,6 +756,7 @@ Public Class MappingLoadPage
         If (Me._extractionCompleted) Then
             Dim previewRecords As New ShowMetadataForm(True) With {.ShowComputation = False, .RecordCount = Me.m_TaskSettings.TotalMeatadataCount, .PagewiseReader = Me.m_TaskSettings, .m_tasksettings = Me.m_TaskSettings}
             previewRecords.ShowDialog()
+            previewRecords.Dispose()
         End If
         Me.FindForm.Refresh()
 
