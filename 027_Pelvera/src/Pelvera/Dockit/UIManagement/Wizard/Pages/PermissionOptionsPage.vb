@@ -138,6 +138,7 @@ Friend Class PermissionOptionsPage
     Private Sub btnLoad_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLoad.Click
         Dim dlg As New ProfileManagerDialog
         dlg.ShowDialog(Me)
+        dlg.Dispose()
         LoadProfiles()
     End Sub
     Private Sub LoadProfiles()
