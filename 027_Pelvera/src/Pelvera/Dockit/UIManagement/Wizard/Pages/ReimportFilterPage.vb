@@ -521,8 +521,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 
         Private Sub ShowSelectFailedItemsDialog(ByVal selectedSourceIndex As String, ByVal sourcePath As String, ByVal destinationPath As String, ByVal completed As String, ByVal errors As String, ByVal uncomplete As String)
 
-            Dim dialog As New SelectFailedItemsDialog(_taskType, _taskSettings, selectedSourceIndex, sourcePath, destinationPath, completed, errors, uncomplete)
-            dialog.ShowDialog()
+            Using dialog As New SelectFailedItemsDialog(_taskType, _taskSettings, selectedSourceIndex, sourcePath, destinationPath, completed, errors, uncomplete)
+                dialog.ShowDialog()
+            End Using
 
         End Sub
 
