@@ -206,6 +206,7 @@ Partial Public Class RulesPage : Implements Pelvera.Windows.Application.UI.IWiza
         Else
             ' Rebuilds the list from the settings, whatever the dialog did with the items
             ' collection it was given.
+            FileRuleListBox.Items.Clear()
             LoadFileRules(_fileMetadataRuleSettings.Rules.Rules, _fileMetadataRuleSettings.Rules.DisplayRules)
         End If
 
@@ -239,6 +240,7 @@ Partial Public Class RulesPage : Implements Pelvera.Windows.Application.UI.IWiza
                 LoadFolderRules(_folderMetadataRuleSettings.Rules.Rules, _folderMetadataRuleSettings.Rules.DisplayRules)
             End If
         Else
+            FolderRuleListBox.Items.Clear()
             LoadFolderRules(_folderMetadataRuleSettings.Rules.Rules, _folderMetadataRuleSettings.Rules.DisplayRules)
         End If
         ' Set whether or not the dialog was accepted.
@@ -263,8 +265,10 @@ Partial Public Class RulesPage : Implements Pelvera.Windows.Application.UI.IWiza
             With e.Graphics
                 ' The white fill covers the highlight painted by DrawBackground, so a selected row
                 ' shows only through the focus rectangle.
-                .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                .DrawString(list.Items(e.Index).ToString(), New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New PointF(e.Bounds.X, (e.Bounds.Y)))
+                .FillRectangle(Brushes.White, e.Bounds)
+                Using boldFont As New Font(e.Font, FontStyle.Bold)
+                    .DrawString(list.Items(e.Index).ToString(), boldFont, Brushes.Red, New PointF(e.Bounds.X, (e.Bounds.Y)))
+                End Using
             End With
 
             e.DrawFocusRectangle()
@@ -272,8 +276,8 @@ Partial Public Class RulesPage : Implements Pelvera.Windows.Application.UI.IWiza
         End If
         e.DrawBackground()
         With e.Graphics
-            .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-            .DrawString(list.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, (e.Bounds.Y)))
+            .FillRectangle(Brushes.White, e.Bounds)
+            .DrawString(list.Items(e.Index).ToString(), e.Font, Brushes.Black, New PointF(e.Bounds.X, (e.Bounds.Y)))
         End With
 
         e.DrawFocusRectangle()
@@ -286,8 +290,10 @@ Partial Public Class RulesPage : Implements Pelvera.Windows.Application.UI.IWiza
         If e.Index = 0 AndAlso String.Equals(list.Items(e.Index).ToString, My.Resources.Commons.NohwndTrue, StringComparison.InvariantCultureIgnoreCase) Then
             e.DrawBackground()
             With e.Graphics
-                .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                .DrawString(list.Items(e.Index).ToString(), New Font(e.Font, FontStyle.Bold), New SolidBrush(Color.Red), New PointF(e.Bounds.X, (e.Bounds.Y)))
+                .FillRectangle(Brushes.White, e.Bounds)
+                Using boldFont As New Font(e.Font, FontStyle.Bold)
+                    .DrawString(list.Items(e.Index).ToString(), boldFont, Brushes.Red, New PointF(e.Bounds.X, (e.Bounds.Y)))
+                End Using
             End With
 
             e.DrawFocusRectangle()
@@ -295,8 +301,8 @@ Partial Public Class RulesPage : Implements Pelvera.Windows.Application.UI.IWiza
         End If
         e.DrawBackground()
         With e.Graphics
-            .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-            .DrawString(list.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, (e.Bounds.Y)))
+            .FillRectangle(Brushes.White, e.Bounds)
+            .DrawString(list.Items(e.Index).ToString(), e.Font, Brushes.Black, New PointF(e.Bounds.X, (e.Bounds.Y)))
         End With
 
         e.DrawFocusRectangle()
