@@ -104,7 +104,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                 End If
                 If optCreateSchedule.Checked Then
                     If Not _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim()) Then
-                        If _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim()) Then
+                        If _taskSettings.ScheduleSettings.IsTaskExists(txtExportTaskName.Text.Trim(), False) Then
                             If txtExportTaskName.ReadOnly Then
                                 MessageBox.Show(bo.cbd() & txtExportTaskName.Text.Trim() & bo.cbe(), captionText, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Else
@@ -142,14 +142,15 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                     ' returns True after Update() only, without calling Save(), so IsDirty stays
                     ' True.
                     If txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
-                        Dim sch As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                        If sch.ShowDialog(FindForm()) = DialogResult.OK Then
-                            IsDirty = True
-                            Update()
-                            Return True
-                        Else
-                            Return False
-                        End If
+                        Using sch As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                            If sch.ShowDialog(FindForm()) = DialogResult.OK Then
+                                IsDirty = True
+                                Update()
+                                Return True
+                            Else
+                                Return False
+                            End If
+                        End Using
                     End If
                 End If
                 ' Update() runs before Save() so the saved settings reflect the current page.
