@@ -503,6 +503,7 @@ Partial Class TaskSettingsPage
             ' The password is flagged as changed only when the dialog returns OK.
             _taskSettings.ScheduleSettings.HasPasswordChanged = True
         End If
+        dialog.Dispose()
     End Sub
 
     Private Sub cmdAdvanced_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdvanced.Click
@@ -517,6 +518,7 @@ Partial Class TaskSettingsPage
             DisplayScheduleDescription()
         End If
 
+        dialog.Dispose()
         dialog = Nothing
     End Sub
 
@@ -531,6 +533,7 @@ Partial Class TaskSettingsPage
             DisplayScheduleDescription()
         End If
 
+        dialog.Dispose()
         dialog = Nothing
     End Sub
 
