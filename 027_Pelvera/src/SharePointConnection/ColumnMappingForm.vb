@@ -100,6 +100,7 @@ Public Class ColumnMappingForm
             Next
 
         End If
+        SharePointList.Dispose()
 
     End Sub
 
@@ -121,13 +122,13 @@ Public Class ColumnMappingForm
     Private Sub ColumnManager_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ColumnManagerSettings.ColumnManager.Columns.Clear()
         For Each strItem As String In RtxtSharePointColumns.Lines()
-            If Not ColumnManagerSettings.ColumnManager.Columns.Contains(strItem) Then
+            If strItem <> "" AndAlso Not ColumnManagerSettings.ColumnManager.Columns.Contains(strItem) Then
                 ColumnManagerSettings.ColumnManager.Columns.Add(strItem)
             End If
         Next
         ColumnManagerSettings.ColumnManager.MetadataColumns.Clear()
         For Each strItem As String In RtxtMetadataColumns.Lines()
-            If Not ColumnManagerSettings.ColumnManager.MetadataColumns.Contains(strItem) Then
+            If strItem <> "" AndAlso Not ColumnManagerSettings.ColumnManager.MetadataColumns.Contains(strItem) Then
                 ColumnManagerSettings.ColumnManager.MetadataColumns.Add(strItem)
             End If
         Next
@@ -153,6 +154,7 @@ Public Class ColumnMappingForm
                 End If
             Next
         End If
+        Metadatalist.Dispose()
 
     End Sub
 
