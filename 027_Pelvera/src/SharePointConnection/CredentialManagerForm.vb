@@ -115,7 +115,7 @@ Public Class CredentialManagerForm
             selectedItems = Nothing
         End Try
 
-        Return Nothing
+        Return operationStatus
     End Function
 
 #End Region
@@ -142,7 +142,7 @@ Public Class CredentialManagerForm
 #End Region
 
     Private Sub AddProfile(ByVal sender As Object, ByVal e As EventArgs) Handles AddButton.Click
-        Dim addProfileForm As RunAsDialog = New RunAsDialog()
+        Using addProfileForm As RunAsDialog = New RunAsDialog()
         If addProfileForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             Dim operationStatus As Boolean = True
 
@@ -159,6 +159,7 @@ Public Class CredentialManagerForm
             End If
             SetUIControlsState()
         End If
+        End Using
     End Sub
 
     Private Sub RemoveProfiles(ByVal sender As Object, ByVal e As EventArgs) Handles RemoveButton.Click
