@@ -141,8 +141,9 @@ Public Class CredentialsForm
     End Sub
 
     Private Sub CtlProfileBrowse1_DeleteProfile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
-        Dim m_AccountManagement As New CredentialManagerForm
-        m_AccountManagement.ShowDialog(Me)
+        Using m_AccountManagement As New CredentialManagerForm
+            m_AccountManagement.ShowDialog(Me)
+        End Using
         ' The list is reloaded so profiles added or deleted in the manager appear.
         PopulateCredentials()
     End Sub
