@@ -72,9 +72,9 @@ Public Class LoginForm
                     Return New System.Net.NetworkCredential(accountName, pwd, domain)
                 Else
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("LoginForm", My.Resources.Resource.ErrorCouldNotGetCredentials, My.Resources.Resource.ErrorCouldNotGetCredentials)
-                    ' If the name cannot be split into account and domain, this logs and falls
-                    ' back to the process's own credentials.
-                    Return System.Net.CredentialCache.DefaultCredentials
+                    ' If the name cannot be split into account and domain, this logs and uses
+                    ' the name as typed, without a domain, with the typed password.
+                    Return New System.Net.NetworkCredential(Me.UserName, pwd)
                 End If
             End If
         End Get
