@@ -228,13 +228,11 @@ Public Class MappingValidationDialog
 
                         val = IClassExt.PathCreation(mappedDestinationColumns, dictionary, itemValue, targetValue)
 
-                        ' Only the last result row decides the outcome: its remark (column 2)
-                        ' equal to msg019 means no further files. An empty result table leaves the
-                        ' value from the previous item.
+                        ' Any result row whose remark (column 2) differs from msg019 means further
+                        ' files. An empty result table means no further files.
+                        hasMoreFiles = False
                         For Each row As DataRow In IClassExt.ResultTable.Rows
-                            If String.Equals(row.Item(2).ToString(), msg019, StringComparison.InvariantCultureIgnoreCase) Then
-                                hasMoreFiles = False
-                            Else
+                            If Not String.Equals(row.Item(2).ToString(), msg019, StringComparison.InvariantCultureIgnoreCase) Then
                                 hasMoreFiles = True
                             End If
                         Next
@@ -262,6 +260,8 @@ Public Class MappingValidationDialog
             End If
 
         Catch myException As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("Validator", msg008, myException.Message)
+            MessageBox.Show(myException.Message)
         End Try
 
     End Sub
