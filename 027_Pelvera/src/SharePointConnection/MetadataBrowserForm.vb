@@ -278,10 +278,9 @@ Public Class MetadataBrowserForm
             ' Columns are built only on the first load; later pages reuse them.
             If MetadataDataGridView.ColumnCount = 0 Then
                 For Each column As DataColumn In _datatable.Columns
-                    ' And binds tighter than OrElse. Outside items-to-import mode every column is
-                    ' added, including hidden ones. In that mode the Id column and hidden columns
-                    ' are left out.
-                    If Not ItemsToImportMode OrElse Not (column.ColumnName = "Id") And Not (column.ColumnMapping = MappingType.Hidden) Then
+                    ' Hidden columns are always left out. In items-to-import mode the Id column is
+                    ' left out as well, matching the row values packed below.
+                    If Not (column.ColumnMapping = MappingType.Hidden) AndAlso Not (ItemsToImportMode AndAlso column.ColumnName = "Id") Then
                         AddColumns(MetadataDataGridView, column.ColumnName, column.Caption)
                     End If
                 Next
@@ -313,7 +312,7 @@ Public Class MetadataBrowserForm
                 Dim values(_CountOfColumns - 1) As Object
                 Dim columnCount As Integer = 0
                 For index = 0 To _CountOfColumns - 1
-                    If (_datatable.Columns(index).ColumnMapping = MappingType.Hidden) Then
+                    If (_datatable.Columns(index).ColumnMapping = MappingType.Hidden) OrElse (ItemsToImportMode AndAlso _datatable.Columns(index).ColumnName = "Id") Then
                         Continue For
                     End If
                     values(columnCount) = row(index)
