@@ -171,8 +171,7 @@ Public Class MetadataForm
             End If
             Me.MetadataDataGridView.Invoke(New RefreshGridHandler(AddressOf AdjustGridColumns))
             AppEnvironmentHost.GridNativeHelper.SendMessage(IntPtr.Zero)
-            Me.MetadataDataGridView.Refresh()
-            AppEnvironmentHost.GridNativeHelper.SendMessage(Me.MetadataDataGridView.Handle)
+            Me.MetadataDataGridView.Invoke(New RefreshGridHandler(AddressOf RefreshGridDrawing))
 
             processStatusUpdater.MarqueeStyle = False
             processStatusUpdater.UpdaterUI.Refresh()
@@ -207,6 +206,7 @@ Public Class MetadataForm
             Next
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("DBConnectionCreator", ResourceDictionary.READ_FILE_ERROR, ex.Message)
+            errorMessage = ex.Message
         Finally
             ' Finally always runs, after an error, a failed count or a cancel. It reports 100
             ' percent and refreshes the navigation buttons and status.
@@ -254,7 +254,11 @@ Public Class MetadataForm
             End If
 
             dcColumn = grid.Columns(index)
-            dcColumn.SortMode = DataGridViewColumnSortMode.NotSortable
+            If grid.InvokeRequired Then
+                grid.Invoke(New Action(Of DataGridViewColumn)(AddressOf SetColumnNotSortable), dcColumn)
+            Else
+                SetColumnNotSortable(dcColumn)
+            End If
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceDictionary.TitleLabel, ResourceDictionary.ADD_COLUMN_ERROR, _
@@ -306,6 +310,15 @@ Public Class MetadataForm
     Private Sub AdjustGridColumns()
         Me.MetadataDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         AppEnvironmentHost.GridNativeHelper.FitColumnWidths(Me.MetadataDataGridView)
+    End Sub
+
+    Private Sub RefreshGridDrawing()
+        Me.MetadataDataGridView.Refresh()
+        AppEnvironmentHost.GridNativeHelper.SendMessage(Me.MetadataDataGridView.Handle)
+    End Sub
+
+    Private Sub SetColumnNotSortable(ByVal column As DataGridViewColumn)
+        column.SortMode = DataGridViewColumnSortMode.NotSortable
     End Sub
 
     Private Delegate Function ColumnAddHandler(ByVal columnName As String, ByVal caption As String) As Integer
