@@ -20,6 +20,7 @@ Public Class MoveFilesForm
     Private Delegate Sub CheckSumCallback(ByVal checkSumSet As System.Data.DataSet)
     Private Delegate Sub ProgressStyleCallback(ByVal style As System.Windows.Forms.ProgressBarStyle)
     Private Delegate Sub EnabledCallback(ByVal bEnabled As Boolean)
+    Private Delegate Sub StatusUpdateCallback(ByVal sender As Object, ByVal statusInfo As TaskStatusInfo)
     Private moveLogfile As String
     Private settingsOnly As Boolean
     Private moveActivityLogFilePath As String = String.Empty
@@ -97,7 +98,7 @@ Public Class MoveFilesForm
                 End If
 
                 movingProcessor.MoveSettings.DeleteDestinationFile = DeleteTheFileAlreadyExistsCheckbox.Checked
-                movingProcessor.MoveSettings.MoveFile = DeleteTheFileAlreadyExistsCheckbox.Checked
+                movingProcessor.MoveSettings.ShouldCreateNewFolderForEachMove = CreateCurrentTimeStampFolderCheckbox.Checked
             Else
                 movingProcessor.MoveSettings.MoveLocation = String.Empty
                 movingProcessor.MoveSettings.MoveUnavailableFolders = False
@@ -343,6 +344,10 @@ Public Class MoveFilesForm
     ''' </param>
     ''' <remarks></remarks>
     Private Sub eventSource_OnTaskStatusUpdate(ByVal sender As Object, ByVal statusInfo As TaskStatusInfo) Handles eventSource.OnTaskStatusUpdate
+        If Me.InvokeRequired Then
+            Me.Invoke(New StatusUpdateCallback(AddressOf eventSource_OnTaskStatusUpdate), sender, statusInfo)
+            Return
+        End If
         Try
             ActionLabel.Text = statusInfo.Message
 
