@@ -81,8 +81,9 @@ Partial Public Class PermissionsForm
     End Sub
 
     Private Sub btnLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoad.Click
-        Dim fd As New CredentialManagerForm
-        fd.ShowDialog(Me)
+        Using fd As New CredentialManagerForm
+            fd.ShowDialog(Me)
+        End Using
         ' The list is rebuilt after the dialog closes, however it was closed. Clearing the items
         ' drops the current selection.
         Me.LoadCredent()
