@@ -91,6 +91,8 @@ Class ReimportActivityForm
             Dim Status As String = String.Empty
 
             If totrows > 0 Then
+                ' The same test on sourcelist chooses the lookup key in UpdateListStatuses.
+                Me.ContentGridView.Invoke(New NoArgAction(AddressOf SetSourceColumnVisibility))
                 For Each row As DataRow In rows
                     sourceIndex = CStr(IIf(row.Item(UiText.dcm()) Is DBNull.Value, "", row.Item(UiText.dcm())))
                     Source = CStr(IIf(row.Item(UiText.dda()) Is DBNull.Value, "", row.Item(UiText.dda())))
@@ -98,13 +100,6 @@ Class ReimportActivityForm
                     Version = CStr(IIf(row.Item("Version") Is DBNull.Value, UiText.dks(), row.Item("Version")))
                     Remarks = CStr(IIf(row.Item("Remarks") Is DBNull.Value, "", row.Item("Remarks")))
                     Status = CStr(IIf(row.Item("Status") Is DBNull.Value, "", row.Item("Status")))
-
-                    ' The same test on sourcelist chooses the lookup key in UpdateListStatuses.
-                    If Me.sourcelist = UiText.dch() Then
-                        ContentGridView.Columns("Source").Visible = False
-                    Else
-                        ContentGridView.Columns("Source").Visible = True
-                    End If
 
                     Me.AddGridRow(Me.ContentGridView, New Object() {sourceIndex, Source, DestinationURL, Version, Remarks, Status})
 
@@ -290,6 +285,14 @@ Class ReimportActivityForm
         For Each row As DataGridViewRow In ContentGridView.Rows
             row.SetValues(imported)
         Next
+    End Sub
+
+    Private Sub SetSourceColumnVisibility()
+        If Me.sourcelist = UiText.dch() Then
+            ContentGridView.Columns("Source").Visible = False
+        Else
+            ContentGridView.Columns("Source").Visible = True
+        End If
     End Sub
 
     Private Delegate Function AddColumnDelegate(ByVal name As String, ByVal caption As String) As Integer
