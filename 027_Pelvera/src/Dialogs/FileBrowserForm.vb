@@ -83,9 +83,9 @@ Public Class FileBrowserForm
                                        CultureInfo.CurrentCulture, firstSize) And _
                         Double.TryParse(secondText, NumberStyles.Any, _
                                         CultureInfo.CurrentCulture, secondSize) Then
-                        ' The sign of the rounded difference, so values closer than 0.5 compare
-                        ' equal: 2.3 against 2.1 gives 0.
-                        result = Math.Sign(Math.Round(firstSize - secondSize))
+                        ' CompareTo orders the values exactly: 2.3 against 2.1 gives a positive
+                        ' result.
+                        result = firstSize.CompareTo(secondSize)
                     Else
                         result = 0
                     End If
@@ -221,7 +221,9 @@ Public Class FileBrowserForm
         CountLabel.Text = ItemList.Items.Count & Strings2.cyx
     End Sub
     Private Sub LocalTree_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles LocalTree.AfterExpand
-        SelectNode(e.Node)
+        If e.Node IsNot LocalTree.SelectedNode Then
+            LocalTree.SelectedNode = e.Node
+        End If
 
     End Sub
     Private Sub LocalTree_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles LocalTree.AfterSelect
@@ -457,6 +459,7 @@ Public Class FileBrowserForm
             ' failure is only logged.
             If icon IsNot Nothing Then
                 FolderImages.Images.Add(key, icon)
+                icon.Dispose()
             Else
                 FolderImages.Images.Add(key, System.Drawing.SystemIcons.Application)
             End If
@@ -1251,10 +1254,13 @@ Public Class FileBrowserForm
 
     Public Sub RefreshNode(ByVal node As System.Windows.Forms.TreeNode)
         If node IsNot Nothing Then
-            node.Nodes.Clear()
-            ' Replacing the children with a single placeholder makes SelectNode treat the node as
-            ' never loaded, so both the child nodes and the list are rebuilt.
-            node.Nodes.Add(Nothing, Strings2.dac, Strings2.cyy)
+            ' The custom root keeps its children, since nothing can load them again.
+            If node.ImageKey <> Strings2.cyc Then
+                node.Nodes.Clear()
+                ' Replacing the children with a single placeholder makes SelectNode treat the node as
+                ' never loaded, so both the child nodes and the list are rebuilt.
+                node.Nodes.Add(Nothing, Strings2.dac, Strings2.cyy)
+            End If
             SelectNode(node)
             CountLabel.Text = ItemList.Items.Count & Strings2.cyx
         End If
@@ -1583,10 +1589,8 @@ Public Class FileBrowserForm
     End Function
     Private Sub UpdateSelectAllCheckBox()
         If ItemGrid.Rows.Count > 0 Then
-            ' Seeded with the inverse of the current state. While the box is unchecked, the result
-            ' is True only if every row is checked; while it is checked, the result is always
-            ' False.
-            Dim allChecked As Boolean = Not SelectAllCheckBox.Checked
+            ' The result is True only if every row is checked.
+            Dim allChecked As Boolean = True
             For Each row As DataGridViewRow In ItemGrid.Rows
                 allChecked = allChecked And row.Cells(0).Value
             Next
