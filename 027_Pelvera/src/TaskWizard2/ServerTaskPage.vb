@@ -51,10 +51,6 @@ Friend Class ServerTaskPage
         ElseIf TypeOf page Is ExcelMetadataPage Then
             Me._settingsPage.Dirty(True)
             Me._taskPage.Dirty(True)
-        Else
-            ' Any other page, including the confirm, options, filter and settings pages, marks the
-            ' task page dirty.
-            Me._taskPage.Dirty(True)
         End If
     End Sub
 
