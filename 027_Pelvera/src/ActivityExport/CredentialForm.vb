@@ -379,10 +379,7 @@ Partial Public Class CredentialForm
                         'Check for saving permission mapping without mapped values.
                         If DomainsGrid.Rows.Count = 0 AndAlso Not allowEmptyMappings Then
                             MessageBox.Show(App.Wizard.Strings2.EmptyDomainMappingPrefix & itemKey & App.Wizard.Strings2.EmptyMappingSuffix, App.Wizard.Strings2.DomainMappingTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            ' TreeNodeCollection.Find matches the node Name, not its Text. If no
-                            ' child of this root has a Name equal to itemKey, indexing the empty
-                            ' array throws and the outer Catch logs it after the warning.
-                            GroupTreeView.SelectedNode = (GroupTreeView.Nodes(1).Nodes.Find(itemKey, False)(0))
+                            GroupTreeView.SelectedNode = FindChildNodeByText(GroupTreeView.Nodes(1), itemKey)
                             Exit Sub
                         End If
                         permissionsSettings = Pelvera.DocKIT.Controls.PermissionsMappingSettings.Load(itemKey, False, True)
@@ -402,7 +399,7 @@ Partial Public Class CredentialForm
                         'Check for saving permission mapping without mapped values.
                         If UsersGrid.Rows.Count = 0 AndAlso Not allowEmptyMappings Then
                             MessageBox.Show(App.Wizard.Strings2.EmptyUserMappingPrefix & itemKey & App.Wizard.Strings2.EmptyMappingSuffix, App.Wizard.Strings2.UserMappingTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            GroupTreeView.SelectedNode = (GroupTreeView.Nodes(2).Nodes.Find(itemKey, False)(0))
+                            GroupTreeView.SelectedNode = FindChildNodeByText(GroupTreeView.Nodes(2), itemKey)
                             Exit Sub
                         End If
                         permissionsSettings = Pelvera.DocKIT.Controls.PermissionsMappingSettings.Load(itemKey, True, False)
@@ -417,7 +414,7 @@ Partial Public Class CredentialForm
                         'Check for saving permission mapping without mapped values.
                         If PermissionsGrid.Rows.Count = 0 AndAlso Not allowEmptyMappings Then
                             MessageBox.Show(App.Wizard.Strings2.EmptyPermissionMappingPrefix & itemKey & App.Wizard.Strings2.EmptyMappingSuffix, App.Wizard.Strings2.PermissionMappingTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            GroupTreeView.SelectedNode = (GroupTreeView.Nodes(3).Nodes.Find(itemKey, False)(0))
+                            GroupTreeView.SelectedNode = FindChildNodeByText(GroupTreeView.Nodes(3), itemKey)
                             Exit Sub
                         End If
                         permissionsSettings = Pelvera.DocKIT.Controls.PermissionsMappingSettings.Load(itemKey, False, False)
@@ -431,7 +428,7 @@ Partial Public Class CredentialForm
                     Case 4
                         If (ValueMappingGrid.GetDataTable().Rows.Count = 0 AndAlso Not allowEmptyMappings) Then
                             MessageBox.Show(App.Wizard.Strings2.EmptyValueMappingPrefix & itemKey & App.Wizard.Strings2.EmptyMappingSuffix, App.Wizard.Strings2.ValueMappingTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            GroupTreeView.SelectedNode = GroupTreeView.Nodes(4).Nodes.Find(itemKey, False)(0)
+                            GroupTreeView.SelectedNode = FindChildNodeByText(GroupTreeView.Nodes(4), itemKey)
                             Exit Sub
                         End If
                         Try
@@ -469,6 +466,13 @@ Partial Public Class CredentialForm
             RaiseStatusChanged()
         End Try
     End Sub
+
+    Private Function FindChildNodeByText(ByVal parent As TreeNode, ByVal text As String) As TreeNode
+        For Each node As TreeNode In parent.Nodes
+            If String.Equals(node.Text.Trim(), text) Then Return node
+        Next
+        Return Nothing
+    End Function
 
     Private Sub OnTreeKeyDown(ByVal sender As Object, ByVal args As KeyEventArgs)
         ' Default and template mappings can't be deleted from the keyboard. The name test ignores
