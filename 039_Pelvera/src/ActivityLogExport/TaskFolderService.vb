@@ -10,18 +10,18 @@ Public Class TaskFolderService
    Implements ITaskFolderBase
 
    ''' <summary>
-   ''' Always returns True, even when the source check fails or an exception is caught and logged,
-   ''' so callers cannot use the result to tell whether anything was copied.
+   ''' Returns True only when the source check passes and the copy finishes without an exception.
    ''' </summary>
    Public Function CopyTask(sourceTaskName As String, destinationTaskName As String, userName As String, password As String) As Boolean
       Dim vprofileSettings As AccountSettingsStore = Nothing
       Dim ltaskSettings As TaskSettings = Nothing
       Dim ldr As DataRow
       Dim ltb As DataTable = Nothing
+      Dim isCopied As Boolean = False
       ldr = Nothing
       Try
-         ' Nothing is read or written unless RQ2tB accepts the source name. The function still
-         ' returns True in that case.
+         ' Nothing is read or written unless RQ2tB accepts the source name. The function then
+         ' returns False.
          If (AccountSettingsStore.RQ2tB(sourceTaskName)) Then
             Dim profileStorePath As String
             Dim taskFilePath As String
@@ -70,6 +70,7 @@ Public Class TaskFolderService
                   profileFilePath = Nothing
                Next
             End If
+            isCopied = True
          End If
 
 
@@ -86,7 +87,7 @@ Public Class TaskFolderService
             vprofileSettings = Nothing
          End If
       End Try
-      Return True
+      Return isCopied
    End Function
    ''' <summary>
    ''' Scans every task folder under GetRootPath for a task whose ItemOptions.ReferenceTemplateName equals
