@@ -30,6 +30,7 @@ Namespace ActivityLogReports
             Dim taskSettings As External.Model.TaskSettings = Nothing
             Dim mainTask As DataRow
             Dim mainTasks As DataTable = Nothing
+            Dim isCopied As Boolean = False
             mainTask = Nothing
 
             Try
@@ -81,6 +82,7 @@ Namespace ActivityLogReports
                             srcFileInfo = Nothing
                         Next
                     End If
+                    isCopied = True
 
                 End If
 
@@ -100,7 +102,7 @@ Namespace ActivityLogReports
                 End If
             End Try
 
-            Return True
+            Return isCopied
         End Function
 
 
