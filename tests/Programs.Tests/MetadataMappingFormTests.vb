@@ -38,4 +38,42 @@ Partial Public Class ImporterMappingRunTests
         Assert.Contains(rows, Function(row) row.Contains("%%Title%%.txt"))
     End Sub
 
+    ''' <summary>
+    ''' Job 6: in the mapping templates window, the approval rows' alternate values (column 3) typed for a column mapping
+    ''' template are saved by the Save button each from its own row: the folder's and the file's approver comment rows keep
+    ''' their own alternate comment, not the status row's.
+    ''' </summary>
+    <Fact>
+    Public Sub ManageTemplatesSavesTheApproverCommentsAlternateValues()
+        MappingSettings.LoadTemplate("Contracts").Save()
+        Dim task As New ImportModel.ContentSource(String.Empty, ServerTaskType)
+        task.TaskName = "Contracts"
+        task.MetadataFileName = _metadataFile.ToLower()
+        task.Save()
+        Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = "Contracts", .TaskType = ServerTaskType, .ApplicationPath = _root}
+
+        DriveWizard(configurator,
+            Sub(page)
+                If page.GetType().Name = "ColumnMappingPage" Then Find(Of Button)(page, "btnManageTemplates").PerformClick()
+            End Sub,
+            Sub(dialog)
+                Dim window As ActivityExport.MetadataMappingForm = TryCast(dialog, ActivityExport.MetadataMappingForm)
+                If window Is Nothing Then Return
+                window.TemplateTreeView.SelectedNode = window.TemplateTreeView.Nodes(0).Nodes.Add("Contracts")
+                ' Rows 6 and 7: the folder's approval status and approver comment; rows 14 and 15: the file's.
+                window.ItemsToMapListView.Items(6).SubItems(3).Text = "Folder approved"
+                window.ItemsToMapListView.Items(7).SubItems(3).Text = "Folder checked by legal"
+                window.ItemsToMapListView.Items(14).SubItems(3).Text = "File approved"
+                window.ItemsToMapListView.Items(15).SubItems(3).Text = "File checked by legal"
+                window.SaveToolStripButton.PerformClick()
+                window.Close()
+            End Sub, New List(Of String))
+
+        Dim saved = MappingSettings.LoadTemplate("Contracts").MetadataSettings
+        Assert.Equal("Folder approved", saved.AlternateFolderContentApprovalStatus)
+        Assert.Equal("Folder checked by legal", saved.AlternateFolderContentApprovalStatusComment)
+        Assert.Equal("File approved", saved.AlternateFileContentApprovalStatus)
+        Assert.Equal("File checked by legal", saved.AlternateFileContentApprovalStatusComment)
+    End Sub
+
 End Class
