@@ -180,4 +180,32 @@ Public Class ImportConnectionDialogsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' FileBrowserForm: F5 on the custom-folders root (the folders browsed to by path) keeps those folders; nothing could
+    ''' load them again.
+    ''' </summary>
+    <Fact>
+    Public Sub FileBrowserKeepsTheBrowsedFoldersWhenTheirRootIsRefreshed()
+        Dim source As String = Path.Combine(_root, "share", "Reports")
+        Directory.CreateDirectory(source)
+        Dim manager As HttpRequestManager = ConnectionBehindParity()
+        Dim task As New ImportModel.ContentSource("", Res.TASK_COMMAND_LINE)
+        task.TaskName = "BrowseItems"
+        task.Site.URL = SiteUrl
+
+        Using dialog As New Dialogs.FileBrowserForm()
+            dialog.SetWizardContext(New SourceModels.WizardContext(task))
+            dialog.SetDataService(__ncc4788e0565f8959b622c539.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
+            dialog.Show()
+            dialog.LocationTextBox.Text = source
+            dialog.BrowseLocationButton.PerformClick()
+            Dim customRoot As TreeNode = dialog.LocalTree.SelectedNode.Parent
+            dialog.LocalTree.SelectedNode = customRoot
+            ' As F5 on the focused local tree does (FileBrowserForm_KeyUp).
+            dialog.RefreshNode(dialog.LocalTree.SelectedNode)
+
+            Assert.Equal(New String() {source}, customRoot.Nodes.Cast(Of TreeNode)().Select(Function(node) CStr(node.Tag)).ToArray())
+        End Using
+    End Sub
+
 End Class
