@@ -391,6 +391,8 @@ Partial Public Class CredentialForm
                         metadataOptions = MappingSettings.Load(currentItemKey)
                         metadataOptions.Rename(dialog.ItemName)
                         metadataOptions.Save()
+                    Else
+                        Exit Sub
                     End If
                 ElseIf GroupTreeView.SelectedNode.Parent.Index = 1 Then
                     sourceFile = AppDirectories.DocKIT_DataDirectory() & Strings2.gch() & GroupTreeView.SelectedNode.Text.Trim() & Strings2.ªж()
@@ -403,9 +405,10 @@ Partial Public Class CredentialForm
                     If File.Exists(sourceFile) Then
                         Try
                             sourceInfo = New FileInfo(sourceFile)
-                            ' A failed copy is swallowed, but the rename and save below still run.
+                            ' A failed copy goes to the outer handler, so no rename or save runs.
                             File.Copy(sourceInfo.FullName, targetFile, True)
                         Catch ex As Exception
+                            Throw
                         Finally
                             sourceInfo = Nothing
                         End Try
