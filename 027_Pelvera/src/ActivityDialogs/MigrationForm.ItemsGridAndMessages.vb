@@ -330,9 +330,8 @@ Partial Public Class MigrationForm
                     If (Double.TryParse(x_val, NumberStyles.Any, CultureInfo.CurrentCulture, intX) And
                         Double.TryParse(y_val, NumberStyles.Any, CultureInfo.CurrentCulture, intY)) Then
 
-                        ' The difference is rounded to Integer, so sizes less than 0.5 apart
-                        ' compare as equal.
-                        return_value = Math.Sign(Math.Round(intX - intY))
+                        ' CompareTo orders the sizes exactly, however close they are.
+                        return_value = intX.CompareTo(intY)
                     Else
 
                         return_value = 0
