@@ -133,6 +133,7 @@ Partial Public Class MigrationForm : Inherits Form : Implements App2.ISourceTree
                 If imgSource.Images.ContainsKey(imageKey) = False Then
                     imgSource.Images.Add(imageKey, icon)
                 End If
+                icon.Dispose()
             Else
                 ' A missing icon falls back to the generic application icon, so nodes naming this
                 ' key still show an image.
