@@ -293,9 +293,9 @@ Friend Class ImportSourcePage
             ' then can the saved sheet name be restored here.
             If Manager.LoadSettings.SheetName <> "" Then
                 If (Me.SheetComboBox.Items.Count > 0) Then
-                    ' FindString is a case-insensitive prefix match. A match at index 0 and no
-                    ' match (-1) both leave the first sheet selected.
-                    If SheetComboBox.FindString(Manager.LoadSettings.SheetName) > 0 Then
+                    ' FindStringExact is a case-insensitive whole-name match. No match (-1)
+                    ' leaves the first sheet selected.
+                    If SheetComboBox.FindStringExact(Manager.LoadSettings.SheetName) >= 0 Then
                         SheetComboBox.Text = Manager.LoadSettings.SheetName
                     Else
                         SheetComboBox.SelectedIndex = 0
@@ -331,7 +331,7 @@ Friend Class ImportSourcePage
             Manager.SourceType = Strings2.CrawlerDataSource()
             If Manager.DefaultUpdateSettings.SheetName <> "" Then
                 If (Me.SheetComboBox.Items.Count > 0) Then
-                    If SheetComboBox.FindString(Manager.DefaultUpdateSettings.SheetName) > 0 Then
+                    If SheetComboBox.FindStringExact(Manager.DefaultUpdateSettings.SheetName) >= 0 Then
                         SheetComboBox.Text = Manager.DefaultUpdateSettings.SheetName
                     Else
                         SheetComboBox.SelectedIndex = 0
