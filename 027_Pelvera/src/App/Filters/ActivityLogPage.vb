@@ -91,9 +91,11 @@ Partial Public Class ActivityLogPage
 
         MyBase.Update()
 
-        ' Assumes UpdateView has already set taskSettings from the wizard.
-        taskSettings.ActivityLogPath = AppEnvironmentHost.CredentialLookup.GetDirectoryPath()
-        Wizard.Controller.ApplicationPath = taskSettings.ApplicationPath
+        ' UpdateView sets taskSettings from the wizard; it stays Nothing when the wizard has none.
+        If Not taskSettings Is Nothing Then
+            taskSettings.ActivityLogPath = AppEnvironmentHost.CredentialLookup.GetDirectoryPath()
+            Wizard.Controller.ApplicationPath = taskSettings.ApplicationPath
+        End If
 
         Status(False)
     End Sub
@@ -103,6 +105,9 @@ Partial Public Class ActivityLogPage
     Private Sub ValidateSettingsButton_Click(ByVal sender As Object, _
                                              ByVal e As System.EventArgs) _
                                              Handles ValidateSettingsButton.Click
+        If taskSettings Is Nothing Then
+            Return
+        End If
         Dim dlg As New SharePointConnection.TaskProgressForm(taskSettings)
         ' Hide the previous result first so that it does not stay on screen when StartTask fails
         ' or the dialog is cancelled.
@@ -137,6 +142,7 @@ Partial Public Class ActivityLogPage
                 ViewActivityPanel.Visible = False
             End If
         End If
+        dlg.Dispose()
     End Sub
 
     Private Sub ViewButton_Click(ByVal sender As System.Object, _
