@@ -39,6 +39,7 @@ Partial Class ExcelMetadataPage
 
         ResetIcon(txtFileName)
         SetDirty(True)
+        cmdViewExtractedMetadata.Enabled = False
 
         trimmedPath = Trim(txtFileName.Text)
         ' An empty path, including the one set by Clear, returns without touching the sheet list.
@@ -352,7 +353,7 @@ Partial Class ExcelMetadataPage
 #Region "Move option related properties and methods"
 
     Private MoveFileExists As Boolean = False
-    Private MoveFilename As Boolean = False
+    Private MoveFilename As String = String.Empty
     Private MoveMetadataFiles As Boolean = False
     Private MoveLocation As String = ""
     Private SaveMoveMetadataOption As FileMoveConstants.MoveOptions = FileMoveConstants.MoveOptions.MetadataFile
