@@ -826,6 +826,7 @@ Friend Class ImportSourcePage
     Private Sub ManageProfilesButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ManageProfilesButton.Click
         Dim profilesDialog As New Dialogs.ManageProfilesDialog()
         profilesDialog.ShowDialog(Me)
+        profilesDialog.Dispose()
         LoadServerList()
         SetChanged(True)
     End Sub
