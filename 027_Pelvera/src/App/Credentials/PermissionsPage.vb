@@ -155,6 +155,7 @@ Partial Friend Class PermissionsPage
     Private Sub btnOpenPerGroup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
         Dim permissionTypes As New ManageProfilesDialog()
         permissionTypes.ShowDialog(Me)
+        permissionTypes.Dispose()
         ' The list is reloaded so that profiles changed in the dialog appear. This also resets the
         ' selection to the blank entry.
         PopulateShareperTypesDetails()
