@@ -423,6 +423,7 @@ Partial Friend Class WebProfilePage
     Private Sub btnProfileMng_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
         Dim ManageProfiles As New SharePointConnection.CredentialManagerForm()
         ManageProfiles.ShowDialog(Me)
+        ManageProfiles.Dispose()
         ' Reloaded so profiles added or removed in the manager dialog show up at once.
         LoadCredentialProfile()
 
