@@ -124,9 +124,9 @@ Friend Class FillInFieldPage
             currentFillinFiels.SourceKind = Strings2.ValNeedToDefine
             If (currentFillinFiels.ffName.MicrosoftListName <> "") Then
                 If Me.ValueBox.Items.Count > 0 Then
-                    ' FindString returns -1 when nothing matches. A match at index 0 takes the
-                    ' Else branch, which selects index 0 anyway.
-                    If (ValueBox.FindString(currentFillinFiels.ffName.MicrosoftListName) > 0) Then
+                    ' FindStringExact matches the whole name and returns -1 when nothing
+                    ' matches, which takes the Else branch and selects index 0.
+                    If (ValueBox.FindStringExact(currentFillinFiels.ffName.MicrosoftListName) >= 0) Then
                         ValueBox.Text = currentFillinFiels.ffName.MicrosoftListName
                     Else
                         ValueBox.SelectedIndex = 0
@@ -165,7 +165,7 @@ Friend Class FillInFieldPage
             currentFillinFiels.SourceKind = Strings2.FFNotDefine
             If (currentFillinFiels.DefaultSource.MicrosoftListName <> "") Then
                 If Me.ValueBox.Items.Count > 0 Then
-                    If (ValueBox.FindString(currentFillinFiels.DefaultSource.MicrosoftListName) > 0) Then
+                    If (ValueBox.FindStringExact(currentFillinFiels.DefaultSource.MicrosoftListName) >= 0) Then
                         ValueBox.Text = currentFillinFiels.DefaultSource.MicrosoftListName
                     Else
                         ValueBox.SelectedIndex = 0
