@@ -57,9 +57,9 @@ Partial Class ExcelMetadataPage
         InitializeHiddenSheetSelection()
         Cursor.Current = Cursors.Default
         If cboSheetName.Items.Count > 0 Then
-            ' FindString is a case-insensitive prefix match. A match at index 0 goes to the Else
-            ' branch, which selects the same item.
-            If cboSheetName.FindString(_PagewiseReader.ContentSettings.ContentSheetName) > 0 Then
+            ' FindStringExact is a case-insensitive whole-name match. No match (-1) goes to the
+            ' Else branch, which selects the first item.
+            If cboSheetName.FindStringExact(_PagewiseReader.ContentSettings.ContentSheetName) >= 0 Then
                 cboSheetName.Text = _PagewiseReader.ContentSettings.ContentSheetName
             Else
                 cboSheetName.SelectedIndex = 0
@@ -176,7 +176,7 @@ Partial Class ExcelMetadataPage
         If _PagewiseReader.ContentSource.ContentSheetName <> "" Then
             If cboSheetName.Items.Count > 0 Then
                 ' This looks in ContentSource, while TextChanged looks in ContentSettings.
-                If cboSheetName.FindString(_PagewiseReader.ContentSource.ContentSheetName) > 0 Then
+                If cboSheetName.FindStringExact(_PagewiseReader.ContentSource.ContentSheetName) >= 0 Then
                     cboSheetName.Text = _PagewiseReader.ContentSource.ContentSheetName
                 Else
                     cboSheetName.SelectedIndex = 0
