@@ -269,9 +269,9 @@ Public Class MetadataImportView
             txtFileName.Text = _taskSettings.Lookup.MetadataFile
 
             If _taskSettings.Lookup.MetadataSheet <> "" AndAlso cboSheetName.Items.Count > 0 Then
-                ' FindString is a case-insensitive prefix match. A match at index 0 takes the Else
-                ' branch, which selects that same item.
-                If cboSheetName.FindString(_taskSettings.Lookup.MetadataSheet) > 0 Then
+                ' FindStringExact is a case-insensitive whole-name match. No match (-1) takes the
+                ' Else branch, which selects the first sheet.
+                If cboSheetName.FindStringExact(_taskSettings.Lookup.MetadataSheet) >= 0 Then
                     cboSheetName.Text = _taskSettings.Lookup.MetadataSheet
                 Else
                     cboSheetName.SelectedIndex = 0
