@@ -238,9 +238,9 @@ Partial Public Class MetadataPage
             ' handler fills SheetComboBox, and the sheet check below depends on it.
             Me.FilePathTextBox.Text = m_Task.Lookup.MetadataFile
             If (m_Task.Lookup.MetadataSheet <> "") AndAlso (Me.SheetComboBox.Items.Count > 0) Then
-                ' FindString matches a prefix and ignores case. A match at index 0 goes to the
-                ' Else branch, which selects that same first item.
-                If Me.SheetComboBox.FindString(m_Task.Lookup.MetadataSheet) > 0 Then
+                ' FindStringExact matches the whole name and ignores case. No match (-1) goes to
+                ' the Else branch, which selects the first item.
+                If Me.SheetComboBox.FindStringExact(m_Task.Lookup.MetadataSheet) >= 0 Then
                     Me.SheetComboBox.Text = m_Task.Lookup.MetadataSheet
                 Else
                     Me.SheetComboBox.SelectedIndex = 0
