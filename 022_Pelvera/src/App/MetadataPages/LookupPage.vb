@@ -172,8 +172,8 @@ Partial Public Class LookupPage
             ' selects its first sheet; the sheet check below relies on that list.
             FilePathBox.Text = taskSettings.Lookup.MetadataFile
             If (Not taskSettings.Lookup.MetadataSheet = "") AndAlso SheetBox.Items.Count > 0 Then
-                ' A match at index 0 goes to the Else branch, which selects the same first item.
-                If SheetBox.FindString(taskSettings.Lookup.MetadataSheet) > 0 Then
+                ' No whole-name match (-1) goes to the Else branch, which selects the first item.
+                If SheetBox.FindStringExact(taskSettings.Lookup.MetadataSheet) >= 0 Then
                     SheetBox.Text = (taskSettings.Lookup.MetadataSheet)
                 Else
                     SheetBox.SelectedIndex = 0
