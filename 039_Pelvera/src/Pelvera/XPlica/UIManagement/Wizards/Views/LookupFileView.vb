@@ -247,9 +247,9 @@ Public Class LookupFileView
             LoadBatchPanel()
             If _taskSettings.Lookup.MetadataSheet <> "" Then
                 If (cboSheetName.Items.Count > 0) Then
-                    ' FindString matches by prefix and returns -1 when nothing matches; a match at
-                    ' index 0 falls to the Else branch, which selects that same item.
-                    If (cboSheetName.FindString(_taskSettings.Lookup.MetadataSheet) > 0) Then
+                    ' FindStringExact matches the whole name and returns -1 when nothing matches,
+                    ' which falls to the Else branch and selects the first item.
+                    If (cboSheetName.FindStringExact(_taskSettings.Lookup.MetadataSheet) >= 0) Then
                         cboSheetName.Text = _taskSettings.Lookup.MetadataSheet
                     Else
                         cboSheetName.SelectedIndex = 0
