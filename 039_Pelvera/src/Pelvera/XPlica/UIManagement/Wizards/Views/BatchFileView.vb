@@ -276,10 +276,9 @@ Public Class BatchFileView
 
             If _taskSettings.BatchOptions.BatchSheetName <> "" Then
                 If Me.cboSheetName.Items.Count > 0 Then
-                    ' FindString is a case-insensitive prefix match that returns -1 when nothing
-                    ' matches. A match at index 0 takes the Else branch, which selects the same
-                    ' item.
-                    If cboSheetName.FindString(_taskSettings.BatchOptions.BatchSheetName) > 0 Then
+                    ' FindStringExact is a case-insensitive whole-name match that returns -1 when
+                    ' nothing matches, which takes the Else branch and selects the first item.
+                    If cboSheetName.FindStringExact(_taskSettings.BatchOptions.BatchSheetName) >= 0 Then
                         cboSheetName.Text = _taskSettings.BatchOptions.BatchSheetName
                     Else
                         cboSheetName.SelectedIndex = 0
