@@ -291,9 +291,9 @@ Public Class MetadataLookupPage : Inherits WizardViews.WizardPageBase
             LoadMetadataFile()
             If (Me.settings.Lookup.MetadataSheet <> "" AndAlso Me.SheetCombo.Items.Count > 0) Then
 
-                ' FindString is a case-insensitive prefix match. A match at index 0 falls to the
-                ' Else branch, which selects the same item.
-                If (Me.SheetCombo.FindString(Me.settings.Lookup.MetadataSheet) > 0) Then
+                ' FindStringExact is a case-insensitive whole-name match. No match (-1) falls to
+                ' the Else branch, which selects the first item.
+                If (Me.SheetCombo.FindStringExact(Me.settings.Lookup.MetadataSheet) >= 0) Then
                     Me.SheetCombo.Text = Me.settings.Lookup.MetadataSheet
                 Else
                     Me.SheetCombo.SelectedIndex = 0
