@@ -262,9 +262,9 @@ Partial Public Class LookupSettingsPage
             currentTaskSettings = CType(Me.Navigator, ActivityLogReports.CopyNavigator).TaskSettings
 
             LoadFilePath()
-            ' A match at index 0 falls into the Else branch, which selects the same item.
+            ' No whole-name match (-1) falls into the Else branch, which selects the first item.
             If currentTaskSettings.Lookup.MetadataSheet <> "" AndAlso SheetComboBox.Items.Count > 0 Then
-                If (SheetComboBox.FindString(currentTaskSettings.Lookup.MetadataSheet) > 0) Then
+                If (SheetComboBox.FindStringExact(currentTaskSettings.Lookup.MetadataSheet) >= 0) Then
                     SheetComboBox.Text = currentTaskSettings.Lookup.MetadataSheet
                 Else
                     SheetComboBox.SelectedIndex = 0
