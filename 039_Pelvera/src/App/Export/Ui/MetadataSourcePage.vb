@@ -151,9 +151,9 @@ Public Class MetadataSourcePage : Implements WizardFramework.IWizardPage
 
             If Not taskSettings.BatchOptions.BatchSheetName = "" Then
                 If ((SheetComboBox.Items.Count > 0)) Then
-                    ' FindString is a case-insensitive prefix match. A match at index 0 takes the
-                    ' first branch, which selects that same item.
-                    If Not SheetComboBox.FindString(taskSettings.BatchOptions.BatchSheetName) > 0 Then
+                    ' FindStringExact is a case-insensitive whole-name match. No match (-1) takes
+                    ' the first branch, which selects the first item.
+                    If Not SheetComboBox.FindStringExact(taskSettings.BatchOptions.BatchSheetName) >= 0 Then
                         SheetComboBox.SelectedIndex = 0
                     Else
                         SheetComboBox.Text = taskSettings.BatchOptions.BatchSheetName
