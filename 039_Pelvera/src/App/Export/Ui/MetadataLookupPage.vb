@@ -428,9 +428,9 @@ Public Class MetadataLookupPage
 
             'set text of metadata sheets
             If Me.taskSettings.Lookup.MetadataSheet <> "" AndAlso Me.SheetComboBox.Items.Count > 0 Then
-                ' FindString matches by prefix, ignores case, and returns -1 when nothing matches.
-                ' A match at index 0 takes the Else branch, which selects the same first item.
-                If Me.SheetComboBox.FindString(Me.taskSettings.Lookup.MetadataSheet) > 0 Then
+                ' FindStringExact matches the whole name, ignores case, and returns -1 when
+                ' nothing matches, which takes the Else branch and selects the first item.
+                If Me.SheetComboBox.FindStringExact(Me.taskSettings.Lookup.MetadataSheet) >= 0 Then
                     Me.SheetComboBox.Text = Me.taskSettings.Lookup.MetadataSheet
                 Else
                     Me.SheetComboBox.SelectedIndex = 0
