@@ -262,10 +262,9 @@ Public Class BatchSourcePage
             sourceProvider = objTaskSettings.SourceSite.Provider
 
             If objTaskSettings.BatchOptions.BatchSheetName <> "" AndAlso Me.cboSheetName.Items.Count > 0 Then
-                ' FindString does a prefix match and returns -1 when nothing matches. Because the
-                ' test is "> 0", a match at index 0 falls into the first branch, which selects
-                ' index 0 anyway.
-                If Not Me.cboSheetName.FindString(objTaskSettings.BatchOptions.BatchSheetName) > 0 Then
+                ' FindStringExact matches the whole name and returns -1 when nothing matches,
+                ' which falls into the first branch and selects index 0.
+                If Not Me.cboSheetName.FindStringExact(objTaskSettings.BatchOptions.BatchSheetName) >= 0 Then
                     Me.cboSheetName.SelectedIndex = 0
                 Else
                     ' With DropDownList style, setting Text selects the matching item.
