@@ -303,7 +303,7 @@ Partial Public Class BatchExportPage2
             Me.sourceProvider = Me.taskSettings.SourceSite.Provider
 
             If (Me.taskSettings.BatchOptions.BatchSheetName <> "" AndAlso cboSheetName.Items.Count > 0) Then
-                If cboSheetName.FindString(Me.taskSettings.BatchOptions.BatchSheetName) > 0 Then
+                If cboSheetName.FindStringExact(Me.taskSettings.BatchOptions.BatchSheetName) >= 0 Then
                     cboSheetName.Text = Me.taskSettings.BatchOptions.BatchSheetName
                 Else
                     cboSheetName.SelectedIndex = 0
