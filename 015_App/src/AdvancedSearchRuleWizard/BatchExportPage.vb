@@ -105,10 +105,10 @@ Friend Class BatchExportPage
                     'Set the sheet name
                     If taskSettings.BatchOptions.BatchSheetName <> "" Then
                         If Not SheetNameCombo.Items.Count <= 0 Then
-                            ' A match at index 0 falls into the Else branch, which selects index 0
-                            ' anyway. SheetNameCombo is a DropDownList, so setting Text only takes
+                            ' No whole-name match (-1) falls into the Else branch, which selects
+                            ' index 0. SheetNameCombo is a DropDownList, so setting Text only takes
                             ' effect for a name already in the list.
-                            If SheetNameCombo.FindString(taskSettings.BatchOptions.BatchSheetName) > 0 Then
+                            If SheetNameCombo.FindStringExact(taskSettings.BatchOptions.BatchSheetName) >= 0 Then
                                 SheetNameCombo.Text = taskSettings.BatchOptions.BatchSheetName
                             Else
                                 SheetNameCombo.SelectedIndex = 0
