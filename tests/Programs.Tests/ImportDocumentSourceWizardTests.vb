@@ -83,4 +83,59 @@ Public Class ImportDocumentSourceWizardTests
         Assert.Equal("Contoso invoices", task.TaskName)
     End Sub
 
+    ''' <summary>
+    ''' SummaryPageSet's account page (CredentialsPage) with an own account chosen and a user name of spaces only: Next
+    ''' stays on the page, as for an empty name, and the task keeps no account.
+    ''' </summary>
+    <Fact>
+    Public Sub AccountPageRefusesAUserNameOfSpaces()
+        Dim task As New ImportModel.ContentSource(String.Empty, TaskType)
+        task.TaskName = "Invoices"
+        task.MetadataFileName = _metadataFile.ToLower()
+        task.Save()
+        task = New ImportModel.ContentSource("Invoices", TaskType)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Invoices", .TaskType = TaskType, .ApplicationPath = _root}
+        Dim pageSet As New PageSets.SummaryPageSet(task.WizardContext)
+
+        Using host As New Form()
+            Dim panel As New Panel With {.Dock = DockStyle.Fill}
+            host.Controls.Add(panel)
+            host.Show()
+            pageSet.Initialize()
+            pageSet.Owner = task.WizardContext
+            pageSet.SetWizardBaseObject(session)
+            pageSet.PopulatePageContainerPanelControls(panel)
+            While pageSet.CurrentPage.GetType().Name <> "CredentialsPage"
+                Application.DoEvents()
+                Assert.True(pageSet.Navigate(Pelvera.DocKIT.PageNavigation.Next), pageSet.CurrentPage.GetType().Name & " did not let the wizard on")
+            End While
+            Dim page As App.Credentials.CredentialsPage = CType(pageSet.CurrentPage, App.Credentials.CredentialsPage)
+            Application.DoEvents()
+            Dim assign As RadioButton = CType(page.GetType().GetProperty("rdAssignPermLevel", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(page), RadioButton)
+            assign.Checked = True
+            page.ProfileComboBox.Text = "   "
+
+            ' The page tells of the missing name in a message box, which is closed here.
+            Dim messages As Integer = 0
+            Using closer As New Timer With {.Interval = 100}
+                AddHandler closer.Tick,
+                    Sub()
+                        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                            If open.GetType().Name = "MessageBoxForm" Then
+                                messages += 1
+                                open.Close()
+                            End If
+                        Next
+                    End Sub
+                closer.Start()
+                Assert.False(pageSet.Navigate(Pelvera.DocKIT.PageNavigation.Next))
+            End Using
+            Assert.Equal(1, messages)
+            Assert.Same(page, pageSet.CurrentPage)
+        End Using
+
+        Assert.True(task.WizardContext.GetCredentials().InheritCredentials())
+        Assert.False(task.WizardContext.GetCredentials().UseCredentials())
+    End Sub
+
 End Class
