@@ -177,6 +177,31 @@ Public Class ImportWizardPagesTests
     End Sub
 
     ''' <summary>
+    ''' The metadata page after a good fetch, its path then typed over with another file and not fetched again: Next
+    ''' stays on the page (View is off until a fetch of the new path), and the task keeps the file it had.
+    ''' </summary>
+    <Fact>
+    Public Sub MetadataFilePageRefusesAPathEditedAfterTheFetch()
+        Dim metadataFile As String = Path.Combine(_root, "metadata.csv")
+        File.WriteAllText(metadataFile, "Path,Title" & Environment.NewLine & "C:\docs\a.txt,First" & Environment.NewLine)
+        Dim otherFile As String = Path.Combine(_root, "other.csv")
+        File.WriteAllText(otherFile, "Path,Title" & Environment.NewLine & "C:\docs\b.txt,Second" & Environment.NewLine)
+        Dim task As New ImportModel.ContentSource("", TaskTypes.MetadataTask)
+        task.MetadataFileName = metadataFile
+
+        Dim page As New App.Filters.ExcelMetadataPage(False, "task")
+        Dim navigator As New PageNavigator(task, page, New App.Filters.SettingsPage(task))
+        Using host As Form = ShowWizard(navigator)
+            Assert.True(Field(Of Button)(page, "cmdViewExtractedMetadata").Enabled)
+
+            Field(Of TextBox)(page, "txtFileName").Text = otherFile
+            Assert.False(navigator.Navigate(Pelvera.DocKIT.PageNavigation.Next))
+            Assert.Same(page, navigator.CurrentPage)
+        End Using
+        Assert.Equal(metadataFile, task.MetadataFileName)
+    End Sub
+
+    ''' <summary>
     ''' Job 6, filters and rules: the rule page (all four navigators add it) lists the task's file rule and, with
     ''' "don't apply" chosen, Next leaves the task's file and folder rules unapplied.
     ''' </summary>
