@@ -437,15 +437,15 @@ Public Class FilterDialog
         If e.Index = 0 AndAlso String.Equals(drawConditonListBox.Items(e.Index).ToString(), String.Empty, StringComparison.InvariantCultureIgnoreCase) Then
             e.DrawBackground()
             Dim g As Graphics = e.Graphics
-            g.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+            g.FillRectangle(Brushes.White, e.Bounds)
             Dim notIequalMark As Image = My.Resources.Not_Equal_To
             g.DrawImage(notIequalMark, New PointF(e.Bounds.X, e.Bounds.Y))
             e.DrawFocusRectangle()
         Else
             e.DrawBackground()
             Dim g As Graphics = e.Graphics
-            g.FillRectangle(New SolidBrush(Color.White), e.Bounds)
-            g.DrawString(drawConditonListBox.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, e.Bounds.Y))
+            g.FillRectangle(Brushes.White, e.Bounds)
+            g.DrawString(drawConditonListBox.Items(e.Index).ToString(), e.Font, Brushes.Black, New PointF(e.Bounds.X, e.Bounds.Y))
             e.DrawFocusRectangle()
         End If
     End Sub
