@@ -608,15 +608,15 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                     With e.Graphics
                         ' White fills over the selection colour from DrawBackground, so only the
                         ' focus rectangle marks the selected row.
-                        .FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                        .FillRectangle(Brushes.White, e.Bounds)
                         .DrawImage(My.Resources.Not_Equal_To, New PointF(e.Bounds.X, e.Bounds.Y))
                     End With
                     e.DrawFocusRectangle()
                 Else
                     e.DrawBackground()
                     With e.Graphics
-                        .FillRectangle(New SolidBrush(Color.White), e.Bounds)
-                        .DrawString(conditionListBox.Items(e.Index).ToString(), e.Font, New SolidBrush(Color.Black), New PointF(e.Bounds.X, e.Bounds.Y))
+                        .FillRectangle(Brushes.White, e.Bounds)
+                        .DrawString(conditionListBox.Items(e.Index).ToString(), e.Font, Brushes.Black, New PointF(e.Bounds.X, e.Bounds.Y))
                     End With
                     e.DrawFocusRectangle()
                 End If
