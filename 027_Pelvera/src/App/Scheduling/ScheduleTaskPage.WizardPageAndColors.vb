@@ -27,6 +27,7 @@ Partial Friend Class ScheduleTaskPage
 		' settings.
 		_TaskSettings = SettingsObject
 		InitializeComponent()
+		_authGroup = grpScheduleDaily
 	End Sub
 	''' <summary>
 	''' Gets whether the Back button is supported in the wizard.

@@ -19,7 +19,7 @@ Partial Class ScheduleTaskPage
     Private _isDirty As Boolean = False
     Private _selectedValue As String = ""
     Private _isInteractiveSelected As Boolean = False
-    Private _authGroup As GroupBox = grpScheduleDaily
+    Private _authGroup As GroupBox
 
     ''' <summary>
     ''' Settings are stored before the designer setup because the selection handlers read
@@ -28,8 +28,11 @@ Partial Class ScheduleTaskPage
     Friend Sub New(ByVal settings As App2.TaskSettings2)
         _taskSettings = settings
         InitializeComponent()
+        _authGroup = grpScheduleDaily
         InitializeStartTimePicker()
-        ProfilePictureBox.Image = New Icon(SystemIcons.Warning, 16, 16).ToBitmap()
+        Using warningIcon As New Icon(SystemIcons.Warning, 16, 16)
+            ProfilePictureBox.Image = warningIcon.ToBitmap()
+        End Using
     End Sub
 
     Private Sub OnBrowseUserClick(ByVal sender As Object, ByVal e As EventArgs) Handles InteractiveManageProfile.Click
