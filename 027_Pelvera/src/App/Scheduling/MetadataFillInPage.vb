@@ -719,7 +719,10 @@ Partial Friend Class MetadataFillInPage
                         txtFileName.ForeColor = System.Drawing.Color.Gray
                         UseBatchFileAsMetadataCheckBox.Checked = True
                     Else
+                        Dim wasSuppressed As Boolean = suppressEvents
+                        suppressEvents = True
                         UseBatchFileAsMetadataCheckBox.Checked = False
+                        suppressEvents = wasSuppressed
                         txtFileName.ForeColor = System.Drawing.Color.Black
                     End If
 
@@ -751,7 +754,10 @@ Partial Friend Class MetadataFillInPage
                         txtFileName.ForeColor = System.Drawing.Color.Gray
                         UseBatchFileAsMetadataCheckBox.Checked = True
                     Else
+                        Dim wasSuppressed As Boolean = suppressEvents
+                        suppressEvents = True
                         UseBatchFileAsMetadataCheckBox.Checked = False
+                        suppressEvents = wasSuppressed
                         txtFileName.ForeColor = System.Drawing.Color.Black
                     End If
                 End If
