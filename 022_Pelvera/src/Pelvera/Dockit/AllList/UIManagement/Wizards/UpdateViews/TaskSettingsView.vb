@@ -22,16 +22,17 @@ Public Class TaskSettingsView
     Private _originalTaskName As String = ""
     Private _isPartialLoad As Boolean = False
     ''' <summary>
-    ''' Field initializers run before InitializeComponent, so this starts as Nothing.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent.
     ''' InvalidateScheduleSettings checks for Nothing before hiding it.
     ''' </summary>
-    Private currentGroup As GroupBox = grpScheduleDaily
+    Private currentGroup As GroupBox
     Private _userName As String
 
     Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
         MyBase.New(viewName)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
 
         ' Must follow InitializeComponent, because the picker exists only from there and this
         ' replaces the designer's custom format.
@@ -42,6 +43,7 @@ Public Class TaskSettingsView
     Friend Sub New(ByVal settings As TaskSettings)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
 
         InitializeStartTimePicker()
     End Sub
