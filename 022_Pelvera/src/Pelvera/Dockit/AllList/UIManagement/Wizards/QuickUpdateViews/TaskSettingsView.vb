@@ -20,10 +20,9 @@ Public Class TaskSettingsView
     Private _isPartialLoad As Boolean = False
     Private _isNew As Boolean = False
     ''' <summary>
-    ''' Field initializers run before InitializeComponent, so this starts as Nothing. The check at
-    ''' 1329 covers the first call.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent.
     ''' </summary>
-    Dim currentGroup As GroupBox = grpScheduleDaily
+    Dim currentGroup As GroupBox
     Dim _userName As String
 
 #Region "Constructor"
@@ -32,6 +31,7 @@ Public Class TaskSettingsView
         MyBase.New(viewName)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
         InitializeStartTimePicker()
     End Sub
 
@@ -39,6 +39,7 @@ Public Class TaskSettingsView
     Friend Sub New(ByVal settings As TaskSettings)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
         ' InitializeStartTimePicker must follow InitializeComponent, because dtpStartTime is
         ' created there.
         InitializeStartTimePicker()
