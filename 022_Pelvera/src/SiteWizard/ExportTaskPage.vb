@@ -24,11 +24,13 @@ Partial Public Class ExportTaskPage
         MyBase.New(designerId)
         _todosTaskSettings = taskSettings
         InitializeComponent()
+        _previousGroupBox = grpScheduleDaily
         SetShortTimeFormat()
     End Sub
     Friend Sub New(ByVal taskSettings As TaskSettings)
         _todosTaskSettings = taskSettings
         InitializeComponent()
+        _previousGroupBox = grpScheduleDaily
         SetShortTimeFormat()
     End Sub
 
@@ -77,11 +79,10 @@ Partial Public Class ExportTaskPage
     Dim _todosTaskSettings As TaskSettings
     Dim _hasInitialized As Boolean = False
     ''' <summary>
-    ''' Field initializers run before the constructor calls InitializeComponent, so grpScheduleDaily
-    ''' is still Nothing here and this field starts as Nothing. DesignScheduleSettings checks for
-    ''' Nothing before hiding it.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent. DesignScheduleSettings
+    ''' checks for Nothing before hiding it.
     ''' </summary>
-    Dim _previousGroupBox As GroupBox = grpScheduleDaily
+    Dim _previousGroupBox As GroupBox
     Dim _todosTaskName As String = ""
     Private m_scheduleTasksUsername As String
 
