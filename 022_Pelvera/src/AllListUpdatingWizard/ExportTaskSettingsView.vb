@@ -72,12 +72,14 @@ Partial Public Class ExportTaskSettingsView
         ' Initialize replace them with the navigator's copy.
         Me.mTaskSettings = TaskSettings
         Me.InitializeComponent()
+        Me.currentScheduleGroup = grpScheduleDaily
         Me.SetDateTimePickerFormat()
     End Sub
 
     Friend Sub New(ByVal TaskSettings As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings)
         Me.mTaskSettings = TaskSettings
         Me.InitializeComponent()
+        Me.currentScheduleGroup = grpScheduleDaily
         Me.SetDateTimePickerFormat()
     End Sub
     Private loadedTaskName As String = ""
@@ -88,10 +90,10 @@ Partial Public Class ExportTaskSettingsView
     Private LoadTaskOptions As Boolean = False
     Private mTaskSettings As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
     ''' <summary>
-    ''' Field initializers run before the constructor calls InitializeComponent, so this starts as
-    ''' Nothing. ShowSchedulePanel checks for Nothing before hiding the previous group.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent. ShowSchedulePanel
+    ''' checks for Nothing before hiding the previous group.
     ''' </summary>
-    Private currentScheduleGroup As GroupBox = grpScheduleDaily
+    Private currentScheduleGroup As GroupBox
     ''' <summary>
     ''' The run-as value at load time. ValidateTaskInput compares against it to decide whether to
     ''' ask for the password.
