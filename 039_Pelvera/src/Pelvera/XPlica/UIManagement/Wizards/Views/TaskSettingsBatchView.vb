@@ -40,11 +40,11 @@ Partial Public Class TaskSettingsBatchView
     Private _hasActiveCredentialSource As Boolean
     Private _hasActiveCredentialDestination As Boolean
     ''' <summary>
-    ''' Field initialisers run before InitializeComponent, so this starts as Nothing.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent.
     ''' InvalidateScheduleSettings assigns it and checks for Nothing before hiding the previous
     ''' group.
     ''' </summary>
-    Private currentGroup As GroupBox = grpScheduleDaily
+    Private currentGroup As GroupBox
     Private _userName As String
 
     ''' <summary>
@@ -65,11 +65,13 @@ Partial Public Class TaskSettingsBatchView
         MyBase.New(viewName)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
     End Sub
 
     Friend Sub New(ByVal settings As TaskSettings)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
     End Sub
 
 #End Region
