@@ -57,10 +57,10 @@ Partial Public Class ScheduleSettingsPage
     Dim CurrentTaskName As String = ""
     Dim TaskLoaded As Boolean = False
     ''' <summary>
-    ''' Field initializers run before InitializeComponent in the constructor, so this starts as
-    ''' Nothing. ManageScheduleView checks for Nothing before hiding it.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent. ManageScheduleView
+    ''' checks for Nothing before hiding it.
     ''' </summary>
-    Dim CurrentView As GroupBox = grpScheduleDaily
+    Dim CurrentView As GroupBox
     Dim TaskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
     Dim CurrRunAsAcc As String
 
@@ -72,6 +72,7 @@ Partial Public Class ScheduleSettingsPage
         MyBase.New(viewName)
         TaskSettings = settings
         InitializeComponent()
+        CurrentView = grpScheduleDaily
         UpdateDateTimeFormat()
         ' The warning icon is set only by this constructor. The Friend constructor leaves the
         ' picture box without an image.
@@ -83,6 +84,7 @@ Partial Public Class ScheduleSettingsPage
     Friend Sub New(ByVal settings As Pelvera.SPListX.Exporting.Model.TaskSettings)
         TaskSettings = settings
         InitializeComponent()
+        CurrentView = grpScheduleDaily
         UpdateDateTimeFormat()
     End Sub
 
