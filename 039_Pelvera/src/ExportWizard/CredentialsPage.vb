@@ -333,6 +333,7 @@ Partial Friend Class CredentialsPage
     Private Sub BrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DestinationBrowseButton.Click, SourceBrowseButton.Click
         Dim profileForm As New MetadataViewer.ProfileManagerForm()
         profileForm.ShowDialog(Me)
+        profileForm.Dispose()
         Me.RefreshUserLists()
         Me.IsDirty = True
     End Sub
