@@ -602,6 +602,7 @@ Partial Public Class ActivityLogExporter
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ModuleName(), ResourceStrings.MetaGetFilePath(), ex.Message)
+            strActivityFileName = ""
         End Try
         Return strActivityFileName
     End Function
