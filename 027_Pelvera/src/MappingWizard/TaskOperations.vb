@@ -27,15 +27,17 @@ Public Class TaskOperations
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function CopyTask(ByVal sourceTaskName As String, ByVal destinationTaskName As String, ByVal userName As String, ByVal password As String) As Boolean Implements Contracts.ITaskOperations.CopyTask
-        ' Returns True whether the copy ran or was skipped; a failure is logged and returns False.
+        ' Returns True only when the copy ran to the end; a skipped or failed copy returns False,
+        ' and a failure is also written to the error log.
         Dim objTaskSettings As App2.TaskSettings2 = Nothing
+        Dim copied As Boolean = False
         'creates the directory and copy all contained files of source to the destination task.
         Dim strDestPath As String
         Dim strFile As String
         Dim oFileInfo As FileInfo
         Try
             ' The copy runs only when IsDuplicateTaskName reports the source name; otherwise
-            ' nothing is written or copied and the method still returns True.
+            ' nothing is written or copied and the method returns False.
             If Contracts.AppPaths.IsDuplicateTaskName(sourceTaskName) Then
                 Dim strLogPath As String = "", strActivityLogPathWithTaskName As String = ""
                 strActivityLogPathWithTaskName = Contracts.AppPaths.TasksDirectoryPath + "\" + sourceTaskName
@@ -94,6 +96,7 @@ Public Class TaskOperations
                         oFileInfo = Nothing
                     Next
                 End If
+                copied = True
             End If
         Catch ex As Exception
             ' The password is not among the logged parameters; keep it out.
@@ -114,7 +117,7 @@ Public Class TaskOperations
                 End If
             End If
         End Try
-        Return True
+        Return copied
 
     End Function
 
