@@ -15,19 +15,19 @@ Public Class ActivityViewerJoinTests
     End Sub
 
     ''' <summary>The run's folder with an activity log of three libraries (the log's names are the string table's placeholders).</summary>
-    Private Shared Function NewRunFolder() As String
+    Private Shared Function NewRunFolder(Optional ByVal invoicesFolderUploads As Integer = 0) As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "t27x-run-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
         IO.Directory.CreateDirectory(folder)
-        Dim entry As Func(Of String, Object, XElement) =
-            Function(name, uploadSize) New XElement("Stat",
+        Dim entry As Func(Of String, Object, Integer, XElement) =
+            Function(name, uploadSize, folderUploads) New XElement("Stat",
                 New XAttribute("IdentifierName_", "ProductStat_"), New XAttribute("Listname_", name),
                 New XAttribute("UploadFileCount_", 3), New XAttribute("RecordFiles_", 1), New XAttribute("UploadFileSize_", uploadSize),
                 New XAttribute("DownloadFileCount_", ""), New XAttribute("DownloadRecordFile_Count", ""),
                 New XAttribute("UploadFileCount_Lib", 0), New XAttribute("DownloadFileCount_Lib", 0), New XAttribute("DownloadFileSize_Count", 0),
                 New XAttribute("UploadFileSize_Lib", 0), New XAttribute("DownloadFileSize_Count_Lib", 0), New XAttribute("RecordFiles_Lib", 0),
-                New XAttribute("DownloadFileSize_Lib", 0), New XAttribute("FolderUploadFileCount", 0), New XAttribute("FolderDownloadFileCount", 0))
+                New XAttribute("DownloadFileSize_Lib", 0), New XAttribute("FolderUploadFileCount", folderUploads), New XAttribute("FolderDownloadFileCount", 0))
         ' An entry whose size is no number is listed but adds nothing to the totals.
-        Dim log As New XElement("ActivityLog", entry("Contracts", 2), entry("Invoices", 3), entry("Broken", "many"))
+        Dim log As New XElement("ActivityLog", entry("Contracts", 2, 0), entry("Invoices", 3, invoicesFolderUploads), entry("Broken", "many", 0))
         log.Save(folder & "Log_")
         Return folder
     End Function
@@ -88,6 +88,39 @@ Public Class ActivityViewerJoinTests
             Assert.StartsWith("TotalUsage_Lib_Folder_I|", reportRows(3))
             Assert.EndsWith("5 KB", reportRows(3).Split("|"c)(1))
             Assert.True(canSave)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASummaryShowsTheFolderColumnWhenOnlyALaterLibraryHasFolderCounts()
+        ' The first library has no folder counts; the second has two folder uploads.
+        Dim folder As String = NewRunFolder(2)
+        Using window As New Tasks.MainForm()
+            Dim handle As IntPtr = window.LogGrid.Handle
+            Dim row As New DataGridViewRow()
+            row.CreateCells(window.LogGrid, Nothing, "10:00", "10:05", "0:05", "", "", "", "remarks", "", Nothing, True)
+            row.Tag = folder
+            window.LogGrid.Rows.Add(row)
+            window.LogGrid.CurrentCell = window.LogGrid.Rows(0).Cells(1)
+
+            Dim headers As New List(Of String)
+            Dim report As New List(Of String)
+            OnActivityLogDialogShown(
+                Sub(dialog)
+                    Dim pages As TabControl = CType(dialog.Controls.Find("TaskActivityPageContainer", True)(0), TabControl)
+                    Dim grid As DataGridView = CType(CType(pages.TabPages(0).Controls(0), WizardFramework.GridContainer).ContentView, DataGridView)
+                    headers.AddRange(grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))
+                    report.AddRange(RowTexts(grid))
+                End Sub)
+
+            window.DoAction(Tasks.Resources2.Action06())
+
+            ' The folder column follows the name, upload and download columns on every row, the totals included.
+            Assert.Equal("FileSize_", headers(3))
+            Assert.Equal(4, report.Count)
+            Assert.Equal("0OpeningBrace_0ClosingBrace_", report(0).Split("|"c)(3))
+            Assert.Equal("2OpeningBrace_0ClosingBrace_", report(1).Split("|"c)(3))
+            Assert.Equal("2OpeningBrace_Total0ClosingBrace_", report(3).Split("|"c)(3))
         End Using
     End Sub
 
