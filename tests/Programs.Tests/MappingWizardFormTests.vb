@@ -159,4 +159,75 @@ Public Class MappingWizardFormTests
         Assert.Equal(savedNames, copy.ColumnMapping.Columns.Select(Function(c) c.Destination).ToArray())
     End Sub
 
+    ''' <summary>
+    ''' A row's value dialog (MappingWizard.SetValueForm) whose source is a function column the settings already hold: set
+    ''' leaves the stored file property columns as they are, and the function stays selected.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingAnExistingFunctionAsTheSourceKeepsItOutOfTheFilePropertyColumns()
+        Const formula As String = "Left([Title],3)"
+        Dim stored As New Pelvera.DocKIT.Controls.ColumnManagerSettings()
+        stored.ColumnManager.FunctionColumns.Add(formula)
+        stored.Save()
+        Dim selectedAfterSet As String = Nothing
+        Using window As New MappingWizard.MappingWizardForm(True)
+            Dim steps As New List(Of Func(Of Boolean))
+            steps.Add(Function()
+                          If Not window.Visible Then Return False
+                          window.TemplateTreeView.SelectedNode = window.TemplateTreeView.Nodes(0)
+                          window.NewToolStripButton.PerformClick()
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          Dim d = OpenDialog(Of SharePointConnection.DestinationNameForm)()
+                          If d Is Nothing Then Return False
+                          Find(Of TextBox)(d, "txtDestinationName").Text = "Contracts"
+                          Find(Of ComboBox)(d, "cboGroup").SelectedIndex = 0
+                          Find(Of Button)(d, "cmdOK").PerformClick()
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          If OpenDialog(Of SharePointConnection.DestinationNameForm)() IsNot Nothing Then Return False
+                          window.ItemsToMapListView.Items(0).Selected = True
+                          window.EditButton.PerformClick()
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          Dim d = OpenDialog(Of MappingWizard.SetValueForm)()
+                          If d Is Nothing Then Return False
+                          ' Choosing the function opens its formula dialog.
+                          d.GCBSource.SelectedItem = d.GCBSource.Items.Cast(Of MappingWizard.ItemDescriptor)().First(Function(i) i.Display = formula)
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          Dim d = OpenDialog(Of Pelvera.Dockit.UIManagement.FunctionBuilder)()
+                          If d Is Nothing Then Return False
+                          d.DialogResult = DialogResult.Cancel
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          If OpenDialog(Of Pelvera.Dockit.UIManagement.FunctionBuilder)() IsNot Nothing Then Return False
+                          Dim d = OpenDialog(Of MappingWizard.SetValueForm)()
+                          d.SetValueButton.PerformClick()
+                          Dim selected As MappingWizard.ItemDescriptor = TryCast(d.GCBSource.SelectedItem, MappingWizard.ItemDescriptor)
+                          If selected IsNot Nothing Then selectedAfterSet = selected.Display
+                          d.DialogResult = DialogResult.Cancel
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          If OpenDialog(Of MappingWizard.SetValueForm)() IsNot Nothing Then Return False
+                          window.Close()
+                          Return True
+                      End Function)
+            Dim failure As Func(Of Exception) = Drive(window, steps)
+            window.ShowDialog()
+            Assert.Null(failure())
+        End Using
+
+        Dim saved As Pelvera.DocKIT.Controls.ColumnManagerSettings = Pelvera.DocKIT.Controls.ColumnManagerSettings.LoadOrCreate()
+        Assert.DoesNotContain(formula, saved.ColumnManager.FilePropertyColumns)
+        Assert.Equal({formula}, saved.ColumnManager.FunctionColumns.ToArray())
+        Assert.Equal(formula, selectedAfterSet)
+    End Sub
+
 End Class
