@@ -138,6 +138,7 @@ Partial Friend Class ActivityLogEntry
    Public Sub LoadActivityLogViewerDialog(controller As IActivityLogController, viewer As IActivityLogViewer)
       Dim lDialog As MetadataViewer.TaskActivityForm = New MetadataViewer.TaskActivityForm(controller, viewer)
       lDialog.ShowDialog(Me)
+      lDialog.Dispose()
       lDialog = Nothing
    End Sub
 
