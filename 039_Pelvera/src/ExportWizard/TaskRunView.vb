@@ -107,6 +107,7 @@ Public Class TaskRunView
         Dim logDialog As New MetadataViewer.TaskActivityForm(controller, viewer)
         ' Modal with this page as owner, so the wizard waits until the viewer closes.
         logDialog.ShowDialog(Me)
+        logDialog.Dispose()
         logDialog = Nothing
     End Sub
 
