@@ -170,6 +170,7 @@ Public Class MappingWizardFormTests
         stored.ColumnManager.FunctionColumns.Add(formula)
         stored.Save()
         Dim selectedAfterSet As String = Nothing
+        Dim chosen As Boolean = False
         Using window As New MappingWizard.MappingWizardForm(True)
             Dim steps As New List(Of Func(Of Boolean))
             steps.Add(Function()
@@ -181,7 +182,7 @@ Public Class MappingWizardFormTests
             steps.Add(Function()
                           Dim d = OpenDialog(Of SharePointConnection.DestinationNameForm)()
                           If d Is Nothing Then Return False
-                          Find(Of TextBox)(d, "txtDestinationName").Text = "Contracts"
+                          Find(Of TextBox)(d, "txtDestinationName").Text = "Agreements"
                           Find(Of ComboBox)(d, "cboGroup").SelectedIndex = 0
                           Find(Of Button)(d, "cmdOK").PerformClick()
                           Return True
@@ -197,6 +198,7 @@ Public Class MappingWizardFormTests
                           If d Is Nothing Then Return False
                           ' Choosing the function opens its formula dialog.
                           d.GCBSource.SelectedItem = d.GCBSource.Items.Cast(Of MappingWizard.ItemDescriptor)().First(Function(i) i.Display = formula)
+                          chosen = True
                           Return True
                       End Function)
             steps.Add(Function()
@@ -206,7 +208,7 @@ Public Class MappingWizardFormTests
                           Return True
                       End Function)
             steps.Add(Function()
-                          If OpenDialog(Of Pelvera.Dockit.UIManagement.FunctionBuilder)() IsNot Nothing Then Return False
+                          If Not chosen OrElse OpenDialog(Of Pelvera.Dockit.UIManagement.FunctionBuilder)() IsNot Nothing Then Return False
                           Dim d = OpenDialog(Of MappingWizard.SetValueForm)()
                           d.SetValueButton.PerformClick()
                           Dim selected As MappingWizard.ItemDescriptor = TryCast(d.GCBSource.SelectedItem, MappingWizard.ItemDescriptor)
