@@ -61,7 +61,7 @@ Namespace Pelvera.Dockit.UIManagement
 
                     Dim task1Filepath As String = String.Empty
 
-                    Dim showData As New Dialogs.ShowMetadataForm(False)
+                    Using showData As New Dialogs.ShowMetadataForm(False)
                     showData.ShowComputation = False
 
                     ' Unlike the other branches, this one loads the task from the activity log
@@ -99,10 +99,12 @@ Namespace Pelvera.Dockit.UIManagement
 
                     End If
 
+                    End Using
+
                 ElseIf e.Url.AbsolutePath = BrowserConstants.NAVIGATE_CONTENT_VERSION_METADATA_FILE OrElse e.Url.AbsolutePath = BrowserConstants.NAVIGATE_PROPERTIES_METADATA_FILE Then
 
                     e.Cancel = True
-                    Dim showData As New Dialogs.ShowMetadataForm(True)
+                    Using showData As New Dialogs.ShowMetadataForm(True)
                     showData.ShowComputation = False
 
                     task = New TaskSettings(Me.TaskName, Me.TaskType, TaskManager.TasksFolderPath)
@@ -133,11 +135,13 @@ Namespace Pelvera.Dockit.UIManagement
 
                     End If
 
+                    End Using
+
                 ElseIf e.Url.AbsolutePath = BrowserConstants.NAVIGATE_CONTENT_VERSION_BATCH_FILE OrElse e.Url.AbsolutePath = BrowserConstants.NAVIGATE_PROPERTIES_BATCH_FILE Then
 
 
                     e.Cancel = True
-                    Dim showData As New Dialogs.ShowMetadataForm(False)
+                    Using showData As New Dialogs.ShowMetadataForm(False)
                     showData.ShowComputation = False
 
                     task = New TaskSettings(Me.TaskName, Me.TaskType, TaskManager.TasksFolderPath)
@@ -168,6 +172,7 @@ Namespace Pelvera.Dockit.UIManagement
 
                     End If
 
+                    End Using
 
                 ElseIf e.Url.AbsolutePath = BrowserConstants.NAVIGATE_WEB_SSO_SYNC Then
 
@@ -195,7 +200,7 @@ Namespace Pelvera.Dockit.UIManagement
                     ' even a message.
                     If Not String.IsNullOrEmpty(_dtLastRunChecking) Then
 
-                        Dim _previewFrm As New Dialogs.PrevalidationViewer
+                        Using _previewFrm As New Dialogs.PrevalidationViewer
                         _previewFrm.TaskName = task.TaskName
                         _previewFrm.TaskType = task.TaskType
 
@@ -252,6 +257,7 @@ Namespace Pelvera.Dockit.UIManagement
                         DateTime.TryParse(_dtLastRunChecking, _tmpdtLastruntime)
                         _previewFrm.lastRun = _tmpdtLastruntime
                         _previewFrm.ShowDialog()
+                        End Using
 
                     End If
 
