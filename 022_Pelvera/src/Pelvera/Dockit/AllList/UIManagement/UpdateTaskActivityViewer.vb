@@ -84,6 +84,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             ' the grids and saved tables.
             _infoIcon = ResizeIcon()
 
+            '******************Summary******************
+            _summaryActivityView = New AdvancedActivityPageView(TabCaptions.UpdateTaskSummary)
+
             '******************Detailed Activity Log******************
             _detailedActivityView = New FilterableActivityPageView(TabCaptions.UpdateTaskRecordLevelActivity)
             _detailedActivityView.Description = FrameworkResourceManager.iRecordLevelActivity
