@@ -133,4 +133,55 @@ Public Class UpgradeTests
         End Using
         Assert.True(Directory.Exists(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "Alpha")))
     End Sub
+
+    ''' <summary>An older version's task whose settings file can't be read is reported as failed, not as upgraded.</summary>
+    <Fact>
+    Public Sub OldTaskWithAnUnreadableSettingsFileIsReportedAsFailed()
+        Dim oldTasks As String = Path.Combine(_folder, "Old", "Tasks")
+        Directory.CreateDirectory(Path.Combine(oldTasks, "Alpha"))
+        File.WriteAllText(Path.Combine(oldTasks, "Alpha", "Details.XML"), "<TaskSettings><Details")
+
+        Dim options As New Global.Options.AppOptions()
+        options._targetPath = oldTasks
+        options._outputFolder = Path.Combine(_folder, "Old", "Output")
+        options._fontSize = 5
+        options._parameters.Add("Alpha", "Alpha_new")
+        Dim completion As New Completion()
+        Dim page As New Global.Upgrade.UpgradeProgressView("Progress", options, completion)
+        Dim worker As New Thread(AddressOf page.RunUpgradeThread)
+        worker.Start()
+        Assert.True(completion.Performed.Wait(TimeSpan.FromMinutes(2)), "the upgrade did not finish")
+
+        Dim reportRow As DataRow = options._resultTable.Rows.Find("Alpha")
+        Assert.NotNull(reportRow)
+        Assert.Equal(Pelvera.DMS.Constants.DMS_ACTIVITY_ERRORS_STATUS_FAILURE, reportRow("Status").ToString())
+    End Sub
+
+    ''' <summary>
+    ''' A task of the current version that lies in the current tasks folder, upgraded under a new name: its settings
+    ''' are copied into the new task's folder and load from there.
+    ''' </summary>
+    <Fact>
+    Public Sub CurrentTaskInTheTasksFolderIsUpgradedUnderANewName()
+        Dim task As New Pelvera.Dockit.Importing.Model.TaskSettings("", "LegacyImport")
+        task.TaskName = "Alpha"
+        task.MappingMetadata.MetadataFile = "C:\Data\alpha.xlsx"
+        Assert.True(task.Save(False))
+
+        Dim options As New Global.Options.AppOptions()
+        options._targetPath = Pelvera.DMS.TaskManager.TasksFolderPath
+        options._outputFolder = Path.Combine(_folder, "Old", "Output")
+        options._displayName = Path.Combine(_folder, "Old")
+        options._fontSize = 6
+        options._parameters.Add("Alpha", "Alpha_new")
+        Dim completion As New Completion()
+        Dim page As New Global.Upgrade.UpgradeProgressView("Progress", options, completion)
+        Dim worker As New Thread(AddressOf page.RunUpgradeThread)
+        worker.Start()
+        Assert.True(completion.Performed.Wait(TimeSpan.FromMinutes(2)), "the upgrade did not finish")
+
+        Assert.Equal(Pelvera.DMS.Constants.DMS_ACTIVITY_ERRORS_STATUS_SUCCESS, options._resultTable.Rows.Find("Alpha")("Status").ToString())
+        Dim upgraded As New Pelvera.Dockit.Importing.Model.TaskSettings("Alpha_new", "LegacyImport")
+        Assert.Equal("C:\Data\alpha.xlsx", upgraded.MappingMetadata.MetadataFile)
+    End Sub
 End Class
