@@ -202,6 +202,48 @@ Public Class TaskActivityViewerTests
         Assert.Contains(withoutErrors, Function(row) row.Contains("skipped.txt"))
     End Sub
 
+    ''' <summary>
+    ''' Save writes the task result workbook when the run's library check in its task result file carries no required
+    ''' or actual name (both attributes are optional: the report shows them blank).
+    ''' </summary>
+    <Fact>
+    Public Sub SaveWritesTheTaskResultWhoseLibraryCheckHasNoNames()
+        Dim logFolder As String = Path.Combine(_root, "run") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(logFolder)
+        Call New Xml.Linq.XElement("TaskResult", New Xml.Linq.XElement("LibraryPathVerification",
+            New Xml.Linq.XAttribute("ConnectedDashedName", "true"), New Xml.Linq.XAttribute("CreatedDashedName", "1"),
+            New Xml.Linq.XAttribute("ExisitingDashedName", "true"), New Xml.Linq.XAttribute("LibraryExistingDashedName", "Yes"),
+            New Xml.Linq.XAttribute("LibraryCreatedDashedName", "No"))).Save(logFolder & "DashedTaskResult")
+
+        Dim run As New ActivityExport.ActivityLogItem(TaskName, TaskTypeValue.DocumentMigration, "10:00", "10:01", "0:01", String.Empty, logFolder)
+        Dim viewer As New Pelvera.Dockit.UIManagement.TaskActivityViewer(TaskName, TaskTypeValue.DocumentMigration)
+        Dim workbook As String = Path.Combine(_root, "results.xlsx")
+        Dim saved As Boolean = False
+        Dim ticks As Integer = 0
+        Using window As New CredentialDialogs.TaskActivityForm(run, viewer), timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick,
+                Sub()
+                    If Not window.Visible OrElse saved Then Return
+                    ticks += 1
+                    If ticks > 60 Then window.DialogResult = DialogResult.Abort : Return
+                    If ticks = 1 Then
+                        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
+                        Return
+                    End If
+                    If Application.OpenForms.Cast(Of Form)().Any(Function(open) open.GetType().Name = "ProcessStatusDialog") Then Return
+                    saved = True
+                    CallByName(viewer, "Serialize", CallType.Method, "constTaskStatistics", workbook)
+                    window.DialogResult = DialogResult.Cancel
+                End Sub
+            timer.Start()
+            window.ShowDialog()
+        End Using
+
+        Assert.True(saved)
+        Assert.True(System.IO.File.Exists(workbook))
+        Assert.Equal({"SheetName"}, Pelvera.Windows.Application.Data.OpenXmlManager.Getsheets(workbook).ToArray())
+    End Sub
+
     Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
     End Function
