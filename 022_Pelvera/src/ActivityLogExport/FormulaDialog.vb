@@ -24,15 +24,15 @@ Public Class FormulaDialog
     ''' WrongMethodName.
     ''' </summary>
     Private CharLimitedzeroParamsMethodArray() As String = {AdvGridStringResources_Responder.GetDayMethod}
-    Private CharLimitedonlyParamsMethodArray() As String = {AdvGridStringResources_Responder.RightMethod, AdvGridStringResources_Responder.LeftMethod, AdvGridStringResources_Responder.LTrimMethod, AdvGridStringResources_Responder.RTrimMethod, AdvGridStringResources_Responder.GetTimeMethod, AdvGridStringResources_Responder.GetYearMethod, AdvGridStringResources_Responder.GetMonthMethod, AdvGridStringResources_Responder.GetDateDiffMethod, AdvGridStringResources_Responder.GetStringMethod, AdvGridStringResources_Responder.GetFolderNameMethod}
+    Private CharLimitedonlyParamsMethodArray() As String = {AdvGridStringResources_Responder.RightMethod, AdvGridStringResources_Responder.LeftMethod, AdvGridStringResources_Responder.LTrimMethod, AdvGridStringResources_Responder.RTrimMethod, AdvGridStringResources_Responder.LTrimMethodText, AdvGridStringResources_Responder.RTrimMethodText, AdvGridStringResources_Responder.GetTimeMethod, AdvGridStringResources_Responder.GetYearMethod, AdvGridStringResources_Responder.GetMonthMethod, AdvGridStringResources_Responder.GetDateDiffMethod, AdvGridStringResources_Responder.GetStringMethod, AdvGridStringResources_Responder.GetFolderNameMethod}
     Private CharLimitedmixParamsMethodArray() As String = {AdvGridStringResources_Responder.SplitMethod}
     Private CharLimitedSameParamsMethodArray() As String = {AdvGridStringResources_Responder.IfMethod}
     Private CharLimitednoCharNoQuotesParamsMethodArray() As String = {AdvGridStringResources_Responder.ConcatenateMethod}
-    Private AllMethodArray() As String = {AdvGridStringResources_Responder.GetTimeMethod, AdvGridStringResources_Responder.GetMonthMethod, AdvGridStringResources_Responder.RightMethod, AdvGridStringResources_Responder.LeftMethod, AdvGridStringResources_Responder.LTrimMethodText, AdvGridStringResources_Responder.RTrimMethodText, AdvGridStringResources_Responder.GetYearMethod, AdvGridStringResources_Responder.GetDayMethod, AdvGridStringResources_Responder.GetDateDiffMethod, AdvGridStringResources_Responder.GetStringMethod, AdvGridStringResources_Responder.GetFolderNameMethod, AdvGridStringResources_Responder.SplitMethod, AdvGridStringResources_Responder.IfMethod, AdvGridStringResources_Responder.ConcatenateMethod}
+    Private AllMethodArray() As String = {AdvGridStringResources_Responder.GetTimeMethod, AdvGridStringResources_Responder.GetMonthMethod, AdvGridStringResources_Responder.RightMethod, AdvGridStringResources_Responder.LeftMethod, AdvGridStringResources_Responder.LTrimMethodText, AdvGridStringResources_Responder.RTrimMethodText, AdvGridStringResources_Responder.LTrimMethod, AdvGridStringResources_Responder.RTrimMethod, AdvGridStringResources_Responder.GetYearMethod, AdvGridStringResources_Responder.GetDayMethod, AdvGridStringResources_Responder.GetDateDiffMethod, AdvGridStringResources_Responder.GetStringMethod, AdvGridStringResources_Responder.GetFolderNameMethod, AdvGridStringResources_Responder.SplitMethod, AdvGridStringResources_Responder.IfMethod, AdvGridStringResources_Responder.ConcatenateMethod}
     ''' <summary>
     ''' Methods whose second parameter must be an integer.
     ''' </summary>
-    Private MethodArraywithmorethantwoparams() As String = {AdvGridStringResources_Responder.LeftMethod, AdvGridStringResources_Responder.RightMethod, AdvGridStringResources_Responder.LTrimMethod, AdvGridStringResources_Responder.RTrimMethod, AdvGridStringResources_Responder.GetFolderNameMethod}
+    Private MethodArraywithmorethantwoparams() As String = {AdvGridStringResources_Responder.LeftMethod, AdvGridStringResources_Responder.RightMethod, AdvGridStringResources_Responder.LTrimMethod, AdvGridStringResources_Responder.RTrimMethod, AdvGridStringResources_Responder.LTrimMethodText, AdvGridStringResources_Responder.RTrimMethodText, AdvGridStringResources_Responder.GetFolderNameMethod}
     ''' <summary>
     ''' Methods whose first parameter must look like a date or column.
     ''' </summary>
@@ -130,7 +130,11 @@ Public Class FormulaDialog
         End If
       End If
     Catch ex As Exception
-
+      If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+        MessageBox.Show(ex.Message, AdvGridStringResources_Responder.InvalidFormulaTitle, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2)
+        listOfFormulaProblemLines.Clear()
+        e.Cancel = True
+      End If
     End Try
   End Sub
 
@@ -144,13 +148,25 @@ Public Class FormulaDialog
 
     Private Sub QuestionImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QuestionImage.Click
         ' The help form is modal and owned by this dialog.
-        Dim FormulaExample As New FunctionHelpForm
-        FormulaExample.ShowDialog(Me)
+        Using FormulaExample As New FunctionHelpForm
+            FormulaExample.ShowDialog(Me)
+        End Using
     End Sub
 
+    Private toolTip As ToolTip
+
     Private Sub PictureBox1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles QuestionImage.MouseHover
-        Dim toolTip As New ToolTip()
-        toolTip.SetToolTip(QuestionImage, AdvGridStringResources_Responder.FormulaExamples)
+        If toolTip Is Nothing Then
+            toolTip = New ToolTip()
+            toolTip.SetToolTip(QuestionImage, AdvGridStringResources_Responder.FormulaExamples)
+        End If
+    End Sub
+
+    Private Sub FormulaDialog_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If toolTip IsNot Nothing Then
+            toolTip.Dispose()
+            toolTip = Nothing
+        End If
     End Sub
 
     ''' <summary>
@@ -269,7 +285,7 @@ Public Class FormulaDialog
                         If Object.Equals(formulaString(i), """"c) Then
                             cntr = cntr + 1
                             If cntr Mod 2 = 0 Then
-                                If i + 1 < formulaString.Length - 1 Then
+                                If i + 1 < formulaString.Length Then
                                     If Not Object.Equals(formulaString(i + 1), ")"c) AndAlso Not Object.Equals(formulaString(i + 1), ","c) Then
                                         ' A closing quote directly followed by another quote or a
                                         ' letter or digit counts as a missing space: "ab"cd is
@@ -286,7 +302,7 @@ Public Class FormulaDialog
                                     End If
                                 End If
                             Else
-                                If i - 1 > formulaString.Length - 1 Then
+                                If i - 1 >= 0 Then
                                     If Not Object.Equals(formulaString(i - 1), "("c) AndAlso Not Object.Equals(formulaString(i - 1), ","c) Then
                                         If Not listOfFormulaProblemLines.Contains(AdvGridStringResources_Responder.TextItemNotEnclosed, StringComparer.InvariantCultureIgnoreCase) Then
                                             listOfFormulaProblemLines.Add(AdvGridStringResources_Responder.TextItemNotEnclosed)
@@ -326,7 +342,7 @@ Public Class FormulaDialog
                     tempVariable = tempVariable & textItemListWithoutWhiteSpace(i).CharText
                 Else
                     If textItemListWithoutWhiteSpace(i).TextTokenType = TextTokenType.BracketOpen Then
-                        If textItemListWithoutWhiteSpace(i + 1).TextTokenType = TextTokenType.BracketClose Then
+                        If i + 1 < textItemListWithoutWhiteSpace.Count AndAlso textItemListWithoutWhiteSpace(i + 1).TextTokenType = TextTokenType.BracketClose Then
                             If Not listOfFormulaProblemLines.Contains(AdvGridStringResources_Responder.ParamsMissing & tempVariable & AdvGridStringResources_Responder.ParantheseStart, StringComparer.InvariantCultureIgnoreCase) Then
                                 listOfFormulaProblemLines.Add(AdvGridStringResources_Responder.ParamsMissing & tempVariable & AdvGridStringResources_Responder.ParantheseStart)
                             End If
@@ -523,7 +539,7 @@ Public Class FormulaDialog
                                 If Not listOfFormulaProblemLines.Contains(AdvGridStringResources_Responder.ParamsMissing & keyword & AdvGridStringResources_Responder.ParantheseStart, StringComparer.InvariantCultureIgnoreCase) Then
                                     listOfFormulaProblemLines.Add(AdvGridStringResources_Responder.ParamsMissing & keyword & AdvGridStringResources_Responder.ParantheseStart)
                                 End If
-                            ElseIf (String.Equals(keyword, AdvGridStringResources_Responder.GetMonthMethod, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(keyword, AdvGridStringResources_Responder.GetTimeMethod, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(keyword, AdvGridStringResources_Responder.GetYearMethod, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(keyword, AdvGridStringResources_Responder.GetDateDiffMethod, StringComparison.InvariantCultureIgnoreCase)) AndAlso Not tempParam1.Contains(AdvGridStringResources_Responder.ColumnNameBeginChar) AndAlso Not tempParam1.Contains(AdvGridStringResources_Responder.ColumnNameEndChar) AndAlso Not Date.TryParse(tempParam1, dateParams) AndAlso Not String.Equals(tempParam1, AdvGridStringResources_Responder.ErrorWord, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(tempParam1, AdvGridStringResources_Responder.ErrorWordnoQuotes, StringComparison.InvariantCultureIgnoreCase) Then
+                            ElseIf (String.Equals(keyword, AdvGridStringResources_Responder.GetMonthMethod, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(keyword, AdvGridStringResources_Responder.GetTimeMethod, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(keyword, AdvGridStringResources_Responder.GetYearMethod, StringComparison.InvariantCultureIgnoreCase) Or String.Equals(keyword, AdvGridStringResources_Responder.GetDateDiffMethod, StringComparison.InvariantCultureIgnoreCase)) AndAlso Not tempParam1.Contains(AdvGridStringResources_Responder.ColumnNameBeginChar) AndAlso Not tempParam1.Contains(AdvGridStringResources_Responder.ColumnNameEndChar) AndAlso Not Date.TryParse(tempParam1, dateParams) AndAlso Not String.Equals(tempParam1, AdvGridStringResources_Responder.ErrorWord, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(tempParam1, AdvGridStringResources_Responder.ErrorWordnoQuotes, StringComparison.InvariantCultureIgnoreCase) Then
                                 If Not listOfFormulaProblemLines.Contains(AdvGridStringResources_Responder.TextItem & tempParam1 & AdvGridStringResources_Responder.ParamsInvalid & keyword & AdvGridStringResources_Responder.ParantheseEnd, StringComparer.InvariantCultureIgnoreCase) Then
                                     listOfFormulaProblemLines.Add(AdvGridStringResources_Responder.TextItem & tempParam1 & AdvGridStringResources_Responder.ParamsInvalid & keyword & AdvGridStringResources_Responder.ParantheseEnd)
                                 End If
