@@ -57,8 +57,10 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                 deskNode.ImageKey = bo.to()
                 deskNode.SelectedImageKey = bo.to()
                 ' The Clear is marshalled to the tree's thread and bound to this node's own child
-                ' collection.
-                SourceTreeView.Invoke(New ClearNodes(AddressOf currentTreeNode.Nodes.Clear))
+                ' collection. Child nodes are rebuilt only when the tree is to be filled.
+                If blnAddTree Then
+                    SourceTreeView.Invoke(New ClearNodes(AddressOf currentTreeNode.Nodes.Clear))
+                End If
                 If Not (IsNothing(currentlistview)) Then
                     currentlistview.Items.Clear()
                     SetColHead(2, currentlistview, False, False)
@@ -181,7 +183,9 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                         ' IsFileSystem branch only, and skipped items never get here.
                         If String.IsNullOrEmpty(strName) = False Then
                             'call the getCurrentnode for adding the desktop node 
-                            GetCurrentNode(currentTreeNode, strName, strImageKey, strPath)
+                            If blnAddTree Then
+                                GetCurrentNode(currentTreeNode, strName, strImageKey, strPath)
+                            End If
                             Dim item As New ListViewItem(strName)
                             item.ImageKey = strImageKey
                             item.Tag = strPath
