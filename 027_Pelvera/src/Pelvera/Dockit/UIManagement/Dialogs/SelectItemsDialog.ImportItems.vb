@@ -264,7 +264,9 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                                     ElseIf Pelvera.Dockit.Importing.Model.IO.File.Exists(CStr(li.Tag)) Then
                                         CollectionValue = My.Resources.filesystemFileCollectionName
                                         FileCollectionName = My.Resources.ServerCollectionValue
-                                    Else : Exit Sub
+                                    Else
+                                        FailedToImportList.AppendLine(CStr(li.Tag))
+                                        Continue For
                                     End If
                                     Dim lSize As Long = 0
                                     AddedStatus = CBool(Me.Invoke(New AddItem(AddressOf m_TaskSettings.ItemsToImport.Add), GetIcon(CStr(li.Tag)).ToBitmap(), li.Tag, destinationPath, False, FileCollectionName, CollectionValue, My.Resources.default_NotImplemented, lSize, destListID, destListTitle, destSite, processStatusUpdater))
@@ -392,6 +394,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.MODULE_NAME, NameOf(ValidateDestinationPath), ex.Message)
                 successfulValidation = False
+                Me.Invoke(Function() MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error))
             End Try
             Return successfulValidation
         End Function
