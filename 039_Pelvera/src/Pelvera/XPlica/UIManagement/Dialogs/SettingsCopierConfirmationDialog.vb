@@ -4,7 +4,9 @@ Public Class SettingsCopierConfirmationDialog
     Public Sub New()
         InitializeComponent()
         ' PictureBox takes an Image, so the stock question icon is drawn at 16x16 as a bitmap.
-        Me.QueryTypePictureBox.Image = New System.Drawing.Icon(System.Drawing.SystemIcons.Question, 16, 16).ToBitmap()
+        Using questionIcon As New System.Drawing.Icon(System.Drawing.SystemIcons.Question, 16, 16)
+            Me.QueryTypePictureBox.Image = questionIcon.ToBitmap()
+        End Using
     End Sub
 
     ''' <summary>
