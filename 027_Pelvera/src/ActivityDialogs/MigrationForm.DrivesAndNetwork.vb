@@ -615,7 +615,7 @@ Implements App2.IUIManager, MappingWizard.ILocalizable
             End If
 
             ' Shares are read only when the session was opened. Otherwise the failure is logged
-            ' together with logStatus.
+            ' together with the login call's error text.
             If logStatus = True Then
                 ' Only file system shares are listed.
                 SharesList = network.GetSharesInServer(importNode.Text, Utility.Network.ShareFolderType.FileSystem)
@@ -670,7 +670,7 @@ Implements App2.IUIManager, MappingWizard.ILocalizable
                 ErrorLog.ActiveErrorLogWriter.WriteToLog( _
                 ResourceStrings.dre(), _
                 ResourceStrings.dvx(), _
-                ResourceStrings.dvy(), logStatus)
+                ResourceStrings.dvy(), LogMessage)
             End If
 
         Catch ex As Exception
