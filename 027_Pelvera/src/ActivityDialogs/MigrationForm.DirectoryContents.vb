@@ -505,8 +505,7 @@ NextFile:
                 Return fi.szTypeName.ToString
             Catch e1 As Exception
                 GetFileTypeName = TaskWizard.ResourceStrings.dtv
-                ' Logs the first attempt's exception, not the retry's.
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskWizard.ResourceStrings.dre, TaskWizard.ResourceStrings.dun, ex.Message)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskWizard.ResourceStrings.dre, TaskWizard.ResourceStrings.dun, e1.Message)
             End Try
         Finally
             lResult = 0
