@@ -99,19 +99,25 @@ Public Class LoadFromDCDialog
                 Try
                     processStatusUpdater.MarqueeStyle = True
                     Dim profile As NetworkCredential = Nothing
+                    ' This runs on the process thread, so the controls are read on the form's thread.
+                    Dim selectedIndex As Integer = CInt(Me.Invoke(Function() ProfileList.SelectedIndex))
+                    Dim profileName As String = CStr(Me.Invoke(Function() ProfileList.Text))
+                    Dim dcName As String = CStr(Me.Invoke(Function() txtDCName.Text))
                     ' Index 0 is the Constants.Select placeholder added in LoadProfiles. Only a
                     ' real profile entry looks up credentials.
-                    If ProfileList.SelectedIndex > 0 Then
-                        profile = ProfileManagerBase.GetNetworkCredential(ProfileList.Text)
+                    If selectedIndex > 0 Then
+                        profile = ProfileManagerBase.GetNetworkCredential(profileName)
                     End If
                     ' With no profile, the directory is read under the current Windows identity.
                     If profile Is Nothing Then
-                        DisplayAllUsers(Nothing, txtDCName.Text)
+                        DisplayAllUsers(Nothing, dcName)
                     Else
-                        DisplayAllUsers(profile, txtDCName.Text)
+                        DisplayAllUsers(profile, dcName)
                     End If
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message, "B1100129", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ErrorLog, "B1100129", ex.Message)
+                    DialogResult = System.Windows.Forms.DialogResult.None
                 Finally
                     processStatusUpdater.MarqueeStyle = False
                 End Try
@@ -131,8 +137,12 @@ Public Class LoadFromDCDialog
         ProfileList.SelectedIndex = 0
     End Sub
     Public Sub DisplayAllUsers(ByVal Credential As NetworkCredential, ByVal dcName As String)
+        Dim context As PrincipalContext = Nothing
+        Dim ps As PrincipalSearcher = Nothing
+        Dim psearch As PrincipalSearchResult(Of System.DirectoryServices.AccountManagement.Principal) = Nothing
+        Dim pgroupseachr As PrincipalSearcher = Nothing
+        Dim groupsearch As PrincipalSearchResult(Of System.DirectoryServices.AccountManagement.Principal) = Nothing
         Try
-            Dim context As PrincipalContext = Nothing
             Dim dnsRoot As String = String.Empty
             Dim netbiosName As String = ""
             processStatusUpdater.CanCancel = True
@@ -149,10 +159,10 @@ Public Class LoadFromDCDialog
             End If
             Dim up = New UserPrincipal(context)
             Dim gp = New GroupPrincipal(context)
-            Dim ps = New PrincipalSearcher(up)
-            Dim psearch = ps.FindAll()
-            Dim pgroupseachr = New PrincipalSearcher(gp)
-            Dim groupsearch = pgroupseachr.FindAll()
+            ps = New PrincipalSearcher(up)
+            psearch = ps.FindAll()
+            pgroupseachr = New PrincipalSearcher(gp)
+            groupsearch = pgroupseachr.FindAll()
             For Each obj As UserPrincipal In psearch
                 ' Cancellation is checked only while reading users. A cancelled run still reads
                 ' the groups and ends with OK, keeping the users read so far.
@@ -183,6 +193,12 @@ Public Class LoadFromDCDialog
             ' None keeps the dialog open for a retry. The lists are not cleared, so entries added
             ' before the failure stay, and a retry appends to them.
             DialogResult = System.Windows.Forms.DialogResult.None
+        Finally
+            If groupsearch IsNot Nothing Then groupsearch.Dispose()
+            If pgroupseachr IsNot Nothing Then pgroupseachr.Dispose()
+            If psearch IsNot Nothing Then psearch.Dispose()
+            If ps IsNot Nothing Then ps.Dispose()
+            If context IsNot Nothing Then context.Dispose()
         End Try
     End Sub
 
@@ -196,6 +212,8 @@ Public Class LoadFromDCDialog
         Dim rootDSE As DirectoryEntry = Nothing
         Dim partitions As DirectoryEntry = Nothing
         Dim searchRoot As String = Constants.LDAPPrefix
+        Dim searcher As DirectorySearcher = Nothing
+        Try
         ' Only when both user name and password are empty does it bind without explicit
         ' credentials. Otherwise it binds with them using secure authentication.
         If String.IsNullOrEmpty(UserName) AndAlso String.IsNullOrEmpty(Password) Then
@@ -209,7 +227,7 @@ Public Class LoadFromDCDialog
             searchRoot += rootDSE.Properties(Constants.defaultNamingContext)(0).ToString()
             partitions = New DirectoryEntry(String.Format(Constants.LDAPCrossRefPrefix, DCName, searchRoot), UserName, Password, AuthenticationTypes.Secure)
         End If
-        Dim searcher As DirectorySearcher = New DirectorySearcher(partitions) With { _
+        searcher = New DirectorySearcher(partitions) With { _
             .SearchScope = SearchScope.Subtree, _
             .Filter = String.Format(Constants.netbiosNameSearchFilter, dnsRoot) _
         }
@@ -219,6 +237,11 @@ Public Class LoadFromDCDialog
             netbiosName = results.Properties.Item(Constants.netbiosNameProperty)(0).ToString()
         End If
         Return netbiosName
+        Finally
+            If searcher IsNot Nothing Then searcher.Dispose()
+            If partitions IsNot Nothing Then partitions.Dispose()
+            If rootDSE IsNot Nothing Then rootDSE.Dispose()
+        End Try
     End Function
 
     Private Sub LoadFromDC_Load(sender As Object, e As EventArgs) Handles MyBase.Load
