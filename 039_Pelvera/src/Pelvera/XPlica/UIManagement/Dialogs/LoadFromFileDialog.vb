@@ -45,6 +45,7 @@ Public Class LoadFromFileDialog
                 Me.ShowProcessStatusDialog(New Object() {txtFileName.Text, sheetname}, "")
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
             ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, "cmdOK_Click", ex.Message)
         End Try
     End Sub
