@@ -59,6 +59,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
             Else
                 userName = ProfileList.Text
             End If
+            dialog.Dispose()
             LoadProfiles(True)
             FindAndSelectProfile(ProfileList, userName)
             ClearAllErrors()
@@ -88,6 +89,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
             Else
                 userName = InteractiveProfileList.Text
             End If
+            dialog.Dispose()
             LoadProfiles(False)
             FindAndSelectProfile(InteractiveProfileList, userName)
             ClearAllErrors()
@@ -154,6 +156,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                 DeserializeActiveGroups()
                 SetCategoryColor(categories.SelectedCategory.Name)
             End If
+            categories.Dispose()
         End Sub
 
         Private Sub cbColor_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs) Handles cbColor.DrawItem
