@@ -223,4 +223,38 @@ Public Class ColumnMappingPageTests
         Assert.Contains(mapped, Function(row) row.Item1 = "Project" And row.Item2 = "Programme name")
         Assert.DoesNotContain(mapped, Function(row) row.Item2 = "Programme")
     End Sub
+
+    ''' <summary>
+    ''' Job 6, mapping templates: a task saved with a template whose name starts the basic template's name ("Basic",
+    ''' listed after the basic template) shows that template again when it is reopened, and Next keeps its name.
+    ''' </summary>
+    <Fact>
+    Public Sub EditedTaskKeepsATemplateWhoseNameStartsTheBasicTemplates()
+        Dim navigator As MappingNavigator = Nothing
+        Using form As WizardContainer = ShowWizard(MetadataTask("", "Title", "Project"), navigator)
+            MapRow(Rows(form), 12, "Project", "Programme")
+            Using answer As New Timer() With {.Interval = 100}
+                AddHandler answer.Tick, Sub() AnswerDialogs("Basic")
+                answer.Start()
+                Field(Of Button)(form.ContainerPanel.Controls(0), "btnSaveNewColumnTemplate").PerformClick()
+            End Using
+        End Using
+
+        Dim created As TaskSettings = MetadataTask("Monthly")
+        Using form As WizardContainer = ShowWizard(created, navigator)
+            Field(Of ComboBox)(form.ContainerPanel.Controls(0), "columnMappingCombo").SelectedItem = "Basic"
+            Application.DoEvents()
+            Assert.True(navigator.Navigate(WizardNavigationTypes.Next))
+        End Using
+        Assert.Equal("Basic", created.MappingMetadata.TemplateName)
+        Assert.True(created.Save(False))
+
+        Dim task As New TaskSettings("Monthly", "MetadataImport")
+        task.ReadMetadataFile(1)
+        Using form As WizardContainer = ShowWizard(task, navigator, False)
+            Assert.Equal("Basic", Field(Of ComboBox)(form.ContainerPanel.Controls(0), "columnMappingCombo").SelectedItem)
+            Assert.True(navigator.Navigate(WizardNavigationTypes.Next))
+        End Using
+        Assert.Equal("Basic", task.MappingMetadata.TemplateName)
+    End Sub
 End Class
