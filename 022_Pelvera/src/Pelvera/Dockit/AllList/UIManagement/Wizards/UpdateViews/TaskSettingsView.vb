@@ -616,6 +616,7 @@ Public Class TaskSettingsView
         Else
             userName = ProfileList.Text
         End If
+        dialog.Dispose()
 
         LoadProfiles(True)
         FindAndSelectProfile(ProfileList, userName)
@@ -647,6 +648,7 @@ Public Class TaskSettingsView
         Else
             userName = InteractiveProfileList.Text
         End If
+        dialog.Dispose()
 
         LoadProfiles(False)
         FindAndSelectProfile(InteractiveProfileList, userName)
@@ -1378,6 +1380,7 @@ Public Class TaskSettingsView
             DeserializeActiveGroups()
             SetCategoryColor(objCategories.SelectedCategory.Name)
         End If
+        objCategories.Dispose()
     End Sub
     'EDT#195
     Private Sub SetCategoryColor(CategoryName As String)
