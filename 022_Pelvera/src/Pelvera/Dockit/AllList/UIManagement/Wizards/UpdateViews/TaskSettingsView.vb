@@ -551,6 +551,7 @@ Public Class TaskSettingsView
             ' Marked dirty so that Update writes the schedule settings again.
             IsDirty = True
         End If
+        objSchedulePasswordDialog.Dispose()
     End Sub
     'Bug fix#1039
 
@@ -564,6 +565,7 @@ Public Class TaskSettingsView
             ' The description reads the month list from the trigger, so it is refreshed after OK.
             DisplayScheduleDescription()
         End If
+        monthOptionsDialog.Dispose()
         monthOptionsDialog = Nothing
     End Sub
 
