@@ -306,15 +306,16 @@ Public Class TaskSettingsView
             ' OK saves and accepts the page; Cancel rejects it without saving.
             If txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
                 'EDT#1624 - Scheduler not working 
-                Dim objSchedulePasswordDialog As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                If objSchedulePasswordDialog.ShowDialog(FindForm()) = DialogResult.OK Then
-                    IsDirty = True
-                    Update()
-                    Return True
-                Else
+                Using objSchedulePasswordDialog As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                    If objSchedulePasswordDialog.ShowDialog(FindForm()) = DialogResult.OK Then
+                        IsDirty = True
+                        Update()
+                        Return True
+                    Else
 
-                    Return False
-                End If
+                        Return False
+                    End If
+                End Using
 
             End If
         End If
