@@ -257,4 +257,25 @@ Public Class ColumnMappingPageTests
         End Using
         Assert.Equal("Basic", task.MappingMetadata.TemplateName)
     End Sub
+
+    ''' <summary>
+    ''' Job 6, mapping templates: when the template cannot be saved (a file stands where its folder goes), the page does
+    ''' not list the name as a template.
+    ''' </summary>
+    <Fact>
+    Public Sub TemplateThatCannotBeSavedIsNotListed()
+        Dim navigator As MappingNavigator = Nothing
+        Using form As WizardContainer = ShowWizard(MetadataTask("", "Title", "Project"), navigator)
+            Directory.CreateDirectory(Pelvera.DMS.TaskManager.ColumnMappingFolderPath)
+            File.WriteAllText(Pelvera.DMS.TaskManager.ColumnMappingFolderPath & "\Invoices", "")
+            MapRow(Rows(form), 12, "Project", "Programme")
+            Using answer As New Timer() With {.Interval = 100}
+                AddHandler answer.Tick, Sub() AnswerDialogs("Invoices")
+                answer.Start()
+                Field(Of Button)(form.ContainerPanel.Controls(0), "btnSaveNewColumnTemplate").PerformClick()
+            End Using
+            Dim templates As ComboBox = Field(Of ComboBox)(form.ContainerPanel.Controls(0), "columnMappingCombo")
+            Assert.DoesNotContain("Invoices", templates.Items.Cast(Of Object)().Select(Function(item) item.ToString()))
+        End Using
+    End Sub
 End Class
