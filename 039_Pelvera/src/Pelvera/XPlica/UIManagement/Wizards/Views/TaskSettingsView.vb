@@ -1441,6 +1441,7 @@ Public Class TaskSettingsView
         Else
             selectedProfileName = Me.ProfileList.Text
         End If
+        manager.Dispose()
         ' LoadProfiles resets all three lists to their first item. Only this button's list is
         ' reselected here, and the other two fall back to index 0.
         LoadProfiles()
@@ -1457,6 +1458,7 @@ Public Class TaskSettingsView
         Else
             selectedProfileName = Me.SourceProfileList.Text
         End If
+        manager.Dispose()
         LoadProfiles()
         FindAndSelectProfile(Me.SourceProfileList, selectedProfileName)
         Me.ClearError()
@@ -1471,6 +1473,7 @@ Public Class TaskSettingsView
         Else
             selectedProfileName = Me.DestinationProfileList.Text
         End If
+        manager.Dispose()
         LoadProfiles()
         FindAndSelectProfile(Me.DestinationProfileList, selectedProfileName)
         Me.ClearError()
@@ -1505,6 +1508,7 @@ Public Class TaskSettingsView
             DeserializeActiveGroups()
             SetCategoryColor(obj.SelectedCategory.Name)
         End If
+        obj.Dispose()
     End Sub
     ''' <summary>
     ''' Index -1 is the empty edit area and draws nothing. Each item is a colour swatch 15 pixels
