@@ -760,6 +760,7 @@ Public Class TaskSettingsView
             Me.Refresh()
             IsDirty = True
         End If
+        f.Dispose()
     End Sub
 
     Private Sub cmdAdvanced_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdvanced.Click
@@ -771,6 +772,7 @@ Public Class TaskSettingsView
             scheduleOptions.DoDataExchange(False)
             DisplayScheduleDescription()
         End If
+        scheduleOptions.Dispose()
         scheduleOptions = Nothing
     End Sub
 
@@ -782,6 +784,7 @@ Public Class TaskSettingsView
             selectMonths.DoDataExchange(False)
             DisplayScheduleDescription()
         End If
+        selectMonths.Dispose()
         selectMonths = Nothing
     End Sub
 
