@@ -284,14 +284,15 @@ Public Class TaskSettingsView
             ' saves through Update and returns, and Update applies the same in-progress reset that
             ' appears below.
             If txtRunAs.Text.Trim <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
-                Dim f As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                If f.ShowDialog(CType(Me.FindForm(), IWin32Window)) <> DialogResult.OK Then
-                    Return False
-                Else
-                    IsDirty = True
-                    Update()
-                    Return True
-                End If
+                Using f As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                    If f.ShowDialog(CType(Me.FindForm(), IWin32Window)) <> DialogResult.OK Then
+                        Return False
+                    Else
+                        IsDirty = True
+                        Update()
+                        Return True
+                    End If
+                End Using
             End If
         End If
 
