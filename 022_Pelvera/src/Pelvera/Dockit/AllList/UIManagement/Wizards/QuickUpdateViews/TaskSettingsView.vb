@@ -988,6 +988,7 @@ Public Class TaskSettingsView
             DeserializeActiveGroups()
             SetCategoryColor(category.SelectedCategory.Name)
         End If
+        category.Dispose()
     End Sub
 
     ''' <summary>
