@@ -330,6 +330,7 @@ Public Class TaskSettingsView
             ' HasPasswordChanged is set only when the dialog returns OK.
             _taskSettings.ScheduleSettings.HasPasswordChanged = True
         End If
+        loginDialog.Dispose()
     End Sub
 
     Private Sub cmdSelectMonths_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectMonths.Click
@@ -343,6 +344,7 @@ Public Class TaskSettingsView
             DisplayScheduleDescription()
         End If
 
+        monthSelectionDialog.Dispose()
         monthSelectionDialog = Nothing
     End Sub
 
