@@ -198,16 +198,17 @@ Public Class TaskSettingsView
                 MessageBox.Show(ADGlobal.abt, dialogTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             ElseIf txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
-                Dim loginDialog As New Pelvera.Dockit.UIManagement.Dialogs.SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                If loginDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
-                    IsDirty = True
-                    ' Update is this class's own method and shadows Control.Update by name, so
-                    ' this call copies the page into _taskSettings rather than repainting.
-                    Update()
-                    Return True
-                Else
-                    Return False
-                End If
+                Using loginDialog As New Pelvera.Dockit.UIManagement.Dialogs.SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                    If loginDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
+                        IsDirty = True
+                        ' Update is this class's own method and shadows Control.Update by name, so
+                        ' this call copies the page into _taskSettings rather than repainting.
+                        Update()
+                        Return True
+                    Else
+                        Return False
+                    End If
+                End Using
             End If
         End If
         Update()
