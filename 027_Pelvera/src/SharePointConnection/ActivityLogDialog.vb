@@ -56,6 +56,8 @@ Public Class ActivityLogDialog
             ' The viewer must also derive from FormBase, or this cast throws.
             Me.ActivityViewBase = CType(Me.ActivityViewManager, AppEnvironmentHost.FormBase)
             Me.ActivityViewBase.Subscribe(processStatusUpdater)
+            Me.SaveButton.Visible = Me.ActivityViewBase.CanSaveAs()
+            Me.OpenLogFolderButton.Visible = Me.ActivityViewBase.CanBrowseLogFolder()
 
             ' If the viewer is replaced after the first activation, tabs are rebuilt here; before
             ' that, OnActivated builds them.
