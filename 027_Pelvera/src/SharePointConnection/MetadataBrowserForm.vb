@@ -288,8 +288,7 @@ Public Class MetadataBrowserForm
             MetadataDataGridView.Invoke(New UpdateAction(AddressOf AutoSizeMetadataDisplayWithoutScrollbar))
 
             AppEnvironmentHost.GridNativeHelper.SendMessage(IntPtr.Zero)
-            MetadataDataGridView.Refresh()
-            AppEnvironmentHost.GridNativeHelper.SendMessage(MetadataDataGridView.Handle)
+            MetadataDataGridView.Invoke(New UpdateAction(AddressOf RefreshGridDrawing))
 
             'Setting Marquee style for the progressbar
             processStatusUpdater.MarqueeStyle = False
@@ -390,7 +389,11 @@ Public Class MetadataBrowserForm
 
             Dim column As DataGridViewColumn = oGridView.Columns(columnIndex)
             ' The grid holds one page only, so a sort could only order rows within that page.
-            column.SortMode = DataGridViewColumnSortMode.NotSortable
+            If oGridView.InvokeRequired Then
+                oGridView.Invoke(New Action(Of DataGridViewColumn)(AddressOf SetColumnNotSortable), column)
+            Else
+                SetColumnNotSortable(column)
+            End If
 
 
         Catch ex As Exception
@@ -472,6 +475,15 @@ Public Class MetadataBrowserForm
     Private Sub AutoSizeMetadataDisplayWithoutScrollbar()
         MetadataDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         AppEnvironmentHost.GridNativeHelper.WaitForAndFinalizeCellInDataGridView(MetadataDataGridView)
+    End Sub
+
+    Private Sub RefreshGridDrawing()
+        MetadataDataGridView.Refresh()
+        AppEnvironmentHost.GridNativeHelper.SendMessage(MetadataDataGridView.Handle)
+    End Sub
+
+    Private Sub SetColumnNotSortable(ByVal column As DataGridViewColumn)
+        column.SortMode = DataGridViewColumnSortMode.NotSortable
     End Sub
 
     ''' <summary>
