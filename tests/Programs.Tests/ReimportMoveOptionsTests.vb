@@ -50,4 +50,26 @@ Public Class ReimportMoveOptionsTests
         Assert.True(task.SourceMoveItem.DeleteExistingFile)
     End Sub
 
+    <Fact>
+    Public Sub TimeStampFolderChoiceIsKeptInTheTask()
+        Dim target As String = Path.Combine(_root, "moved")
+        Directory.CreateDirectory(target)
+        Dim task As New ImportModel.ContentSource("", TaskTypes.SharepointOnlineExport)
+
+        Using dialog As New SharePointConnection.MoveFilesForm(task)
+            dialog.Show()
+            Application.DoEvents()
+            Dim control = Function(name As String) CType(dialog.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog), Control)
+            CType(control("optMoveAllFiles"), RadioButton).Checked = True
+            control("txtTargetLocation").Text = target
+            CType(control("CreateCurrentTimeStampFolderCheckbox"), CheckBox).Checked = True
+            CType(control("DeleteTheFileAlreadyExistsCheckbox"), CheckBox).Checked = False
+            CType(control("OKButton"), Button).PerformClick()
+            Application.DoEvents()
+        End Using
+
+        Assert.True(task.SourceMoveItem.CreateTimeStampFolder)
+        Assert.False(task.SourceMoveItem.DeleteExistingFile)
+    End Sub
+
 End Class
