@@ -94,8 +94,9 @@ Public Class LoginForm
 
 #Region "Event Handlers"
     Private Sub ProfileBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
-        Dim oSec As New CredentialManagerForm
-        oSec.ShowDialog(Me)
+        Using oSec As New CredentialManagerForm
+            oSec.ShowDialog(Me)
+        End Using
         ' Profiles may have changed in the manager dialog, so the list is rebuilt.
         BindProfiles()
     End Sub
