@@ -108,8 +108,9 @@ Public Class SharePointConnectDialog
     End Sub
 
     Private Sub OnBrowseClick(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBrowse.Click
-        Dim profileManager As CredentialManagerForm = New CredentialManagerForm()
-        profileManager.ShowDialog(Me)
+        Using profileManager As CredentialManagerForm = New CredentialManagerForm()
+            profileManager.ShowDialog(Me)
+        End Using
         ' The list is reloaded because profiles may have been added or removed. The selection goes
         ' back to the none entry.
         LoadUserProfiles()
