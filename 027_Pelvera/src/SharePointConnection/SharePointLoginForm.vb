@@ -196,8 +196,9 @@ Public Class SharePointLoginForm
     End Sub
 
     Private Sub ProfileManagerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
-        Dim frmUserContext As New CredentialManagerForm
-        frmUserContext.ShowDialog(Me)
+        Using frmUserContext As New CredentialManagerForm
+            frmUserContext.ShowDialog(Me)
+        End Using
 
         ' Reloaded so that accounts added or removed in the manager dialog appear at once.
         LoadProfiles()
