@@ -139,8 +139,9 @@ Public Class UserImportForm
     End Sub
 
     Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
-        Dim credentialManager As CredentialManagerForm = New CredentialManagerForm()
-        credentialManager.ShowDialog(Me)
+        Using credentialManager As CredentialManagerForm = New CredentialManagerForm()
+            credentialManager.ShowDialog(Me)
+        End Using
         ' The list is refilled after the credential manager closes so that added or removed
         ' profiles appear; this also resets the selection to the first entry.
         FillProfileList()
