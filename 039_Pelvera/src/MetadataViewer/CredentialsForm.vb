@@ -36,8 +36,9 @@ Partial Public Class CredentialsForm
         PasswordBox.Tag = String.Empty
     End Sub
     Private Sub ManageUsersButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageUsersButton.Click
-        Dim RC As New ProfileManagerForm
-        RC.ShowDialog(Me)
+        Using RC As New ProfileManagerForm
+            RC.ShowDialog(Me)
+        End Using
 
         ' The list is reloaded because the manager may have added or removed stored logins.
         LoadUsers()
