@@ -130,6 +130,8 @@ Public Class ProfileManagerForm
 
             selectedProfiles = Nothing
         End Try
+
+        Return succeeded
     End Function
 
     Private Sub ClearProfiles()
@@ -160,7 +162,7 @@ Public Class ProfileManagerForm
         ByVal e As EventArgs) Handles AddButton.Click
 
         ' Creates an instance of the add profile dialog.
-        Dim profileDialog As New RunAsPasswordDialog()
+        Using profileDialog As New RunAsPasswordDialog()
         ' Open the Add Profile form.
         If profileDialog.ShowDialog(Me) = DialogResult.OK Then
             Dim added As Boolean = True
@@ -183,6 +185,7 @@ Public Class ProfileManagerForm
             UpdateRemoveButton()
 
         End If
+        End Using
 
     End Sub
 
