@@ -183,12 +183,11 @@ Public Class ValidationDialog
                     ' An item whose column has no formula source gets no row in the grid.
                     If Not String.IsNullOrEmpty(sPath) Then
                         Dim Actualvalue As String = destClient.EvaluateFormula(sPath, currentRow, pPath)
-                        ' Each step overwrites hasError, so the status in column 2 of the last
-                        ' result row decides the summary row.
+                        ' Any result row whose status (column 2) is not success marks the item
+                        ' as failed. An empty result table means no failure.
+                        hasError = False
                         For Each mrow As DataRow In destClient.ResultTable().Rows
-                            If String.Equals(mrow(2).ToString(), ResourceStrings.SuccessStatus(), StringComparison.InvariantCultureIgnoreCase) Then
-                                hasError = False
-                            Else
+                            If Not String.Equals(mrow(2).ToString(), ResourceStrings.SuccessStatus(), StringComparison.InvariantCultureIgnoreCase) Then
                                 hasError = True
                             End If
                         Next
