@@ -46,6 +46,8 @@ Public Class TaskActivityForm
             ' The viewer must also implement IViewerController, or this cast throws.
             activityViewContentAccessors = CType(activityViewerSource, CredentialHelpers.IViewerController)
             activityViewContentAccessors.SetProcessStatusUpdater(processStatusUpdater)
+            SaveButton.Visible = activityViewContentAccessors.HasSerializeSupport()
+            OpenLogFolderButton.Visible = activityViewContentAccessors.HasActivityOpenLogFolderSupport()
             ' Before the first activation, OnActivated builds the tabs. After it, they are rebuilt
             ' here.
             If WasActivated Then
@@ -304,7 +306,7 @@ Public Class TaskActivityForm
 
         activityViewContentAccessors.SetProcessStatusUpdater(processStatusUpdater)
 
-        ' Button visibility is fixed here. Setting ActivityViewer later does not change it.
+        ' The ActivityViewer setter sets the button visibility again for a new viewer.
         SaveButton.Visible = activityViewContentAccessors.HasSerializeSupport()
 
         'If ActivityViewer has OpenActivityLogFolder Support then OpenLogFolderButton is shown
