@@ -656,14 +656,13 @@ Partial Public Class MetadataMappingForm
         ' cleared and refilled.
         If Not Me.suppressColumnUpdate Then
             Me.columnSettings.ColumnManager.Columns.Clear()
-            ' Repeated lines are added once. Blank lines are not filtered, so lines "Title", "",
-            ' "Title" give "Title" and "".
+            ' Repeated lines are added once. Blank lines are not stored.
             For Each column As String In Me.RtxtSharePointColumns.Lines
-                If Not Me.columnSettings.ColumnManager.Columns.Contains(column) Then Me.columnSettings.ColumnManager.Columns.Add(column)
+                If column <> "" AndAlso Not Me.columnSettings.ColumnManager.Columns.Contains(column) Then Me.columnSettings.ColumnManager.Columns.Add(column)
             Next
             Me.columnSettings.ColumnManager.MetadataColumns.Clear()
             For Each column As String In Me.RtxtMetadataColumns.Lines
-                If Not Me.columnSettings.ColumnManager.MetadataColumns.Contains(column) Then Me.columnSettings.ColumnManager.MetadataColumns.Add(column)
+                If column <> "" AndAlso Not Me.columnSettings.ColumnManager.MetadataColumns.Contains(column) Then Me.columnSettings.ColumnManager.MetadataColumns.Add(column)
             Next
             Me.columnSettings.UpdateColumns()
         End If
