@@ -291,13 +291,13 @@ Partial Public Class CredentialForm
             exportOptions.ColumnManager.Columns.Clear()
             Dim _columnName As String
             For Each _columnName In ColumnsTextBox.Lines()
-                If (Not exportOptions.ColumnManager.Columns.Contains(_columnName)) Then
+                If (_columnName <> "" AndAlso Not exportOptions.ColumnManager.Columns.Contains(_columnName)) Then
                     exportOptions.ColumnManager.Columns.Add(_columnName)
                 End If
             Next
             exportOptions.ColumnManager.MetadataColumns.Clear()
             For Each _metadataColumnName As String In MetadataColumnsTextBox.Lines()
-                If (Not exportOptions.ColumnManager.MetadataColumns.Contains(_metadataColumnName)) Then
+                If (_metadataColumnName <> "" AndAlso Not exportOptions.ColumnManager.MetadataColumns.Contains(_metadataColumnName)) Then
                     exportOptions.ColumnManager.MetadataColumns.Add(_metadataColumnName)
                 End If
             Next
