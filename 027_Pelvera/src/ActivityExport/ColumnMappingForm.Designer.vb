@@ -81,7 +81,7 @@ Partial Class ColumnMappingForm
         'CancelButton
         '
         Me.CancelButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.CancelButton.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.CancelButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.CancelButton.Location = New System.Drawing.Point(339, 408)
         Me.CancelButton.Name = Global.Microsoft.VisualBasic.ChrW(406) & Global.Microsoft.VisualBasic.ChrW(1021)
         Me.CancelButton.Size = New System.Drawing.Size(75, 23)
