@@ -96,9 +96,10 @@ Namespace MappingWizard
 									Upgradetotask(sourceTaskName, destinationTaskName, mappingName, oldSettings, isTaskValid)
 								End If
 							Catch ex As Exception
-								' Conversion errors are logged and not rethrown, so the method
-								' still goes on to add a report row below.
+								' Conversion errors are logged and rethrown, so the task is
+								' reported as failed.
 								ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ConversionErrorCategory(), ResourceStrings.MappingConversionFailed(), destinationTaskFolderName, ex.Message)
+								Throw
 							Finally
 								oldSettings = Nothing
 							End Try
@@ -108,11 +109,11 @@ Namespace MappingWizard
 						End If
 					Catch ex As Exception
 						ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ConversionErrorCategory(), ResourceStrings.MappingConversionFailed(), destinationTaskFolderName, ex.Message)
+						Throw
 					End Try
 				End If
-				' This is reached after inner conversion failures too, since those handlers
-				' swallow the exception. UpgradationFailed is written only when an exception
-				' escapes to the outer handler.
+				' Conversion failures are rethrown, so UpgradationFailed is written by the outer
+				' handler.
 				If isTaskValid Then
 					_ReportTable.Rows.Add(sourceTaskName, mappingName, destinationTaskName, destinationTaskName, ResourceStrings.UpgradationSuccessfullyCompleted(), ResourceStrings.UpgradationCompletedDetails())
 				Else
@@ -578,7 +579,7 @@ Namespace MappingWizard
 				Dim v6TasksFolder As String = AppPaths.ConfigBasePath()
 
 				'copy Task files from Base folder to version folder
-				If Directory.Exists(sourceTaskFolderName) And Not String.Equals(sourcetasksettingspath, AppPaths.BasePath(), StringComparison.InvariantCultureIgnoreCase) Then
+				If Directory.Exists(sourceTaskFolderName) And Not String.Equals(sourceTaskFolderName, destinationTaskFolder, StringComparison.InvariantCultureIgnoreCase) Then
 					If Not Directory.Exists(destinationTaskFolder) Then
 						Directory.CreateDirectory(destinationTaskFolder)
 					End If
@@ -671,9 +672,10 @@ Namespace MappingWizard
 					Next
 				End If
 				' True means the source was missing or every file was copied. Any exception
-				' returns False and leaves the files copied so far in place.
+				' is logged and returns False, and leaves the files copied so far in place.
 				Return True
 			Catch ex As Exception
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.UpgradationErrorCategory(), ResourceStrings.CustomMappingUpgradationFailed(), ex.Message)
 				Return False
 			End Try
 		End Function
