@@ -622,9 +622,9 @@ Namespace ActivityExport
                 Dim sourceTaskXmlFilePath As String = System.IO.Path.Combine(sourcetasksPath, DockitContants.TaskFileName)
                 Dim destinationTaskXmlFilePath As String = AppEnvironmentHost.CredentialLookup.TaskXmlFile
 
-                ' The same guard as UpgradeTask applies: copy only from an existing source that is
-                ' not TaskConfig itself.
-                If (Directory.Exists(source) And Not String.Equals(sourcetasksettingspath, AppEnvironmentHost.CredentialLookup.TaskConfig, StringComparison.InvariantCultureIgnoreCase)) Then
+                ' Copy only from an existing source folder that is not the destination task folder
+                ' itself.
+                If (Directory.Exists(source) And Not String.Equals(source, destination, StringComparison.InvariantCultureIgnoreCase)) Then
                     If Not Directory.Exists(destination) Then
                         Directory.CreateDirectory(destination)
                     End If
@@ -712,7 +712,8 @@ Namespace ActivityExport
                 End If
                 Return True
             Catch ex As Exception
-                ' Folders and files copied before the exception stay in place.
+                ' The error is logged. Folders and files copied before the exception stay in place.
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(GeneralResources.ProductTitle, LoggingMessages.TaskUpgradationFailureMessage, ex.Message)
                 Return False
             End Try
         End Function
