@@ -408,15 +408,14 @@ Partial Public Class MetadataMappingForm
     End Function
 
     ''' <summary>
-    ''' Exceptions from UpdateMappingItem are swallowed, and isListModified is set even when the
-    ''' update failed.
+    ''' isListModified is set only when UpdateMappingItem succeeds; an error is shown to the user.
     ''' </summary>
     Private Sub ModifyListView(ByVal new_destination As String, ByVal new_type As String, ByVal new_source As String, ByVal new_default As String, ByVal _isItemExists As Boolean) Implements AppEnvironmentHost.IMappingHost.ModifyListView
         Try
             UpdateMappingItem(new_destination, new_type, new_source, new_default, _isItemExists)
-        Catch ex As Exception
-        Finally
             isListModified = True
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -507,14 +506,14 @@ Partial Public Class MetadataMappingForm
 
     ''' <summary>
     ''' The row is upserted by source, so a repeated source replaces that row's destination. The
-    ''' dirty flag is set even if the upsert throws.
+    ''' dirty flag is set only when the upsert succeeds.
     ''' </summary>
     Private Sub ModifyUserGridView(ByVal new_source As String, ByVal new_destination As String) Implements AppEnvironmentHost.IDesignerHost.ModifyUserGridView
         Try
             UpsertUserRow(new_source, new_destination)
-        Catch ex As Exception
-        Finally
             isUserMappingModified = True
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -524,9 +523,9 @@ Partial Public Class MetadataMappingForm
     Private Sub ModifyDomainGridView(ByVal new_source As String, ByVal new_destination As String) Implements AppEnvironmentHost.IDesignerHost.ModifyDomainGridView
         Try
             UpsertDomainRow(new_source, new_destination)
-        Catch ex As Exception
-        Finally
             isUserMappingModified = True
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -562,14 +561,14 @@ Partial Public Class MetadataMappingForm
     End Property
 
     ''' <summary>
-    ''' Upserts by source. isPermissionMappingModified is set even if the upsert throws.
+    ''' Upserts by source. isPermissionMappingModified is set only when the upsert succeeds.
     ''' </summary>
     Private Sub ModifyPermissionGridView(ByVal new_source As String, ByVal new_destination As String) Implements AppEnvironmentHost.IDesignerState.ModifyPermissionGridView
         Try
             UpsertPermissionRow(new_source, new_destination)
-        Catch ex As Exception
-        Finally
             isPermissionMappingModified = True
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
