@@ -97,9 +97,11 @@ Namespace ActivityExport
                         Dim destUsers As SiteDataResult = targetSourceUser.GetSiteData(TrgtUserCredential, upDefinition, Nothing)
                         ' Old rows are cleared before the request runs, so a failed load leaves
                         ' the list empty rather than showing the previous site's users.
-                        DestinationUsersListView.BeginUpdate()
-                        DestinationUsersListView.Items.Clear()
-                        DestinationUsersListView.EndUpdate()
+                        Me.Invoke(New MethodInvoker(Sub()
+                                                        DestinationUsersListView.BeginUpdate()
+                                                        DestinationUsersListView.Items.Clear()
+                                                        DestinationUsersListView.EndUpdate()
+                                                    End Sub))
                         ' The final True separates the user load from the permission-level load
                         ' below, which passes False with the same definition type.
                         Dim obj2rud As New ListViewLoader(destUsers.GetUrl(), destUsers.GetWebInfo().GetFamily(), DefinitionInfo.DefinitionType.[User], Me, DestinationUsersListView, True)
@@ -130,9 +132,11 @@ Namespace ActivityExport
                         End If
                         Dim destPerm As SiteDataResult = targetSourcePermission.GetSiteData(TrgtUserCredential, upDefinition, Nothing)
 
-                        DestinationPermissionListView.BeginUpdate()
-                        DestinationPermissionListView.Items.Clear()
-                        DestinationPermissionListView.EndUpdate()
+                        Me.Invoke(New MethodInvoker(Sub()
+                                                        DestinationPermissionListView.BeginUpdate()
+                                                        DestinationPermissionListView.Items.Clear()
+                                                        DestinationPermissionListView.EndUpdate()
+                                                    End Sub))
                         Dim obj As New ListViewLoader(destPerm.GetUrl(), destPerm.GetWebInfo().GetFamily(), DefinitionInfo.DefinitionType.[User], Me, DestinationPermissionListView, False)
                         targetSourcePermission.ProcessRequest(RequestType.LoadPermissionLevels, obj, True, "")
 
