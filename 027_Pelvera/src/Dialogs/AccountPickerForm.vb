@@ -103,8 +103,9 @@ Public Class AccountPickerForm
 
 
     Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
-        Dim fm As New ManageProfilesDialog()
-        fm.ShowDialog(Me)
+        Using fm As New ManageProfilesDialog()
+            fm.ShowDialog(Me)
+        End Using
         LoadProfileList()
 
     End Sub
