@@ -285,8 +285,9 @@ Partial Public Class LibraryBrowserForm
 #Region "Profiles"
 
     Private Sub ProfileManagerButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
-        Dim ProfileDialog As New SharePointConnection.CredentialManagerForm
-        ProfileDialog.ShowDialog(Me)
+        Using ProfileDialog As New SharePointConnection.CredentialManagerForm
+            ProfileDialog.ShowDialog(Me)
+        End Using
         LoadProfile()
 
     End Sub
