@@ -142,7 +142,7 @@ Partial Friend Class CredentialsPage
         End If
 
         ' Only the profile name is required here, so an empty password passes this check.
-        If SpecifiedCredentialRadioButton.Checked AndAlso ProfileList.Text = String.Empty Then
+        If SpecifiedCredentialRadioButton.Checked AndAlso Trim(ProfileList.Text) = String.Empty Then
             SetErrorMessage(ProfileList, ResourceStrings.ProfileRequiredMessage())
             If ProfileList.CanFocus Then
                 ProfileList.Focus()
