@@ -259,10 +259,15 @@ Namespace App.Scheduling
                 ' and precede the rows.
                 SharePointcomboBoxSetting()
                 LoadDocKitTemplateMatadataMapping()
-                ' FindString matches the first entry that starts with the name, ignoring case. It
-                ' gives -1 when none does, leaving no template selected. Because isViewLoaded is
-                ' still False, this does not reload the rows.
-                columnMappingCombo.SelectedIndex = columnMappingCombo.FindString(dkTasksettings.ColumnMappingSettings.MappingName)
+                ' FindStringExact matches the whole name, ignoring case. It gives -1 when none does,
+                ' leaving no template selected. An empty stored name keeps FindString, which
+                ' selects the first entry, the default one. Because isViewLoaded is still False,
+                ' this does not reload the rows.
+                If String.IsNullOrEmpty(dkTasksettings.ColumnMappingSettings.MappingName) Then
+                    columnMappingCombo.SelectedIndex = columnMappingCombo.FindString(dkTasksettings.ColumnMappingSettings.MappingName)
+                Else
+                    columnMappingCombo.SelectedIndex = columnMappingCombo.FindStringExact(dkTasksettings.ColumnMappingSettings.MappingName)
+                End If
                 isViewLoaded = True
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ColumnMappingViewName, ResourceStrings.LoadColumnMappingError, ex.Message)
