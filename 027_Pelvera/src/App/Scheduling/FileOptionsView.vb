@@ -204,7 +204,7 @@ Public Class FileOptionsView
     ''' sender.
     ''' </summary>
     Private Sub CreateNewVersion_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DonotOverwriteFileRadioButton.CheckedChanged, OverwriteFileRadioButton.CheckedChanged, CreateNewFileRadioButton.CheckedChanged, CreateNewVersionRadioButton.CheckedChanged
-        CheckedOutOptionsPanel.Enabled = CreateNewVersionRadioButton.Checked
+        CheckedOutOptionsPanel.Enabled = CreateNewVersionRadioButton.Checked And Not taskSettings.GetScheduleOptions().PerformFrequentUpdate()
         ' Under frequent updates, the checked-out options stay locked even when a new version is
         ' chosen.
         CurrentUserCheckedOutGroupBox.Enabled = (CreateNewVersionRadioButton.Checked And
