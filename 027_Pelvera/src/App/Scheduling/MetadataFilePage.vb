@@ -827,9 +827,9 @@ Public Class MetadataFilePage
             Me.cmdClear.Enabled = True
 
             Me.cmdViewExtractedMetadata.Enabled = MetadataAvailable
-            ' Unchecking while suppressEvents is True leaves the chosen file and its columns in
-            ' place.
-            Me.UseBatchFileAsMetadataCheckBox.Checked = False
+            ' Ticked only when the chosen file is the batch metadata file, as TextChanged set it.
+            ' Set while suppressEvents is True, so the chosen file and its columns stay in place.
+            Me.UseBatchFileAsMetadataCheckBox.Checked = (taskSettings.GetBatchSettings().GetMetadataFilePath() = txtFileName.Text)
             Me.DateFormatPanel.Enabled = MetadataAvailable
             ClearError(Me.txtFileName)
         Catch ex As Exception
@@ -902,6 +902,7 @@ Public Class MetadataFilePage
             frmData.PagewiseReader = Me.taskSettings
             frmData.m_tasksettings = Me.taskSettings
             frmData.ShowDialog()
+            frmData.Dispose()
             frmData = Nothing
         End If
         Me.FindForm().Refresh()
