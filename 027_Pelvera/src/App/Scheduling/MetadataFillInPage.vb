@@ -551,7 +551,7 @@ Partial Friend Class MetadataFillInPage
     Private Sub cmdBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         Try
             Me.ClearFieldError(Me.txtFileName)
-            ' The flag stays set until Finally, so unchecking the batch-file box at 1390 does not
+            ' The flag stays set until Finally, so setting the batch-file box at 1390 does not
             ' run its handler, which would call ClearExcelCSVButtons and blank the path just
             ' chosen. txtFileName_TextChanged does not check this flag and still runs at 1384.
             Me.suppressEvents = True
@@ -574,7 +574,8 @@ Partial Friend Class MetadataFillInPage
             Me.processStatusHost.StartProcess(Me, "Metadata", Nothing)
             Me.cmdClear.Enabled = True
             Me.cmdViewExtractedMetadata.Enabled = hasExtractedData
-            Me.UseBatchFileAsMetadataCheckBox.Checked = False
+            ' Ticked only when the chosen file is the batch file, as TextChanged set it.
+            Me.UseBatchFileAsMetadataCheckBox.Checked = (importJob.SourceBrowseDataSource.SourcePath = txtFileName.Text)
             DateFormatPanel.Enabled = hasExtractedData
             Me.ClearFieldError(Me.txtFileName)
 
@@ -637,6 +638,7 @@ Partial Friend Class MetadataFillInPage
             lobjExtractedData.PagewiseReader = importJob
 
             lobjExtractedData.ShowDialog()
+            lobjExtractedData.Dispose()
             lobjExtractedData = Nothing
         End If
 
