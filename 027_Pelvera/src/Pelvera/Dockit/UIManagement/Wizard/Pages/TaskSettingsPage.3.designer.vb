@@ -21,6 +21,7 @@ Partial Friend Class TaskSettingsPage
         MyBase.New(viewName)
         _taskSettings = taskSettings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
     End Sub
 
 #End Region
@@ -128,7 +129,7 @@ Partial Friend Class TaskSettingsPage
 
 
     'variable added to get the current schedule group
-    Private currentGroup As GroupBox = grpScheduleDaily
+    Private currentGroup As GroupBox
 
     Public Overrides Sub Load()
         MyBase.Load()

@@ -13,10 +13,13 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
         Friend Sub New(ByVal settings As TaskSettings)
             _taskSettings = settings
             InitializeComponent()
+            currentGroup = grpScheduleDaily
             InitializeStartTimePicker()
             ' The system warning icon is converted to a 16x16 bitmap for the missing-profile
             ' indicator.
-            ProfilePictureBox.Image = New Icon(SystemIcons.Warning, 16, 16).ToBitmap()
+            Using warningIcon As New Icon(SystemIcons.Warning, 16, 16)
+                ProfilePictureBox.Image = warningIcon.ToBitmap()
+            End Using
         End Sub
 
         Private Sub nudDay_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles nudMonthDay.KeyPress, nudDay.KeyPress, nudIdle.KeyPress, nudWeek.KeyPress
