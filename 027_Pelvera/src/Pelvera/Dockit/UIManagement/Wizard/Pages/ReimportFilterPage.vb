@@ -579,16 +579,32 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 
             ' The resource bitmap is scaled to the system small-icon size, for example 16 by 16 at
             ' 96 DPI, and turned into an Icon for the ViewIcon cells.
-            Dim newBmp As New Bitmap(iconSize.Width, iconSize.Height)
-            Using g As Graphics = Graphics.FromImage(newBmp)
-                Dim srcBmp As Bitmap = My.Resources.ITAGNDA
+            Using newBmp As New Bitmap(iconSize.Width, iconSize.Height)
+                Using g As Graphics = Graphics.FromImage(newBmp)
+                    Using srcBmp As Bitmap = My.Resources.ITAGNDA
 
-                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                g.DrawImage(srcBmp, New Rectangle(Point.Empty, iconSize))
+                        g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                        g.DrawImage(srcBmp, New Rectangle(Point.Empty, iconSize))
+                    End Using
+                End Using
+                Dim hIcon As IntPtr = newBmp.GetHicon()
+                Try
+                    Using tempIcon As Icon = Icon.FromHandle(hIcon)
+                        Return CType(tempIcon.Clone(), Icon)
+                    End Using
+                Finally
+                    Try
+                        DestroyIcon(hIcon)
+                    Catch ex As DllNotFoundException
+                        ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+                    Catch ex As EntryPointNotFoundException
+                    End Try
+                End Try
             End Using
-            Return Icon.FromHandle(newBmp.GetHicon())
 
         End Function
+
+        Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 #End Region
 
