@@ -321,10 +321,12 @@ Partial Public Class ExportTaskSettingsView
                 If screen2.ShowDialog(Me.FindForm) = Windows.Forms.DialogResult.OK Then
                     Me.IsDirty = True
                     screen2.DoDataExchange(False)
+                    screen2.Dispose()
                     screen2 = Nothing
                     Me.PersistTaskSettings()
                     Return True
                 Else
+                    screen2.Dispose()
                     screen2 = Nothing
                     Return False
                 End If
@@ -557,6 +559,7 @@ Partial Public Class ExportTaskSettingsView
             Me.mTaskSettings.ScheduleSettings.HasPasswordChanged = True
             screen.DoDataExchange(False)
         End If
+        screen.Dispose()
         screen = Nothing
 
     End Sub
@@ -570,6 +573,7 @@ Partial Public Class ExportTaskSettingsView
             screen.DoDataExchange(False)
             Me.DisplayScheduleDescription()
         End If
+        screen.Dispose()
         screen = Nothing
     End Sub
 
@@ -582,6 +586,7 @@ Partial Public Class ExportTaskSettingsView
             screen.DoDataExchange(False)
             Me.DisplayScheduleDescription()
         End If
+        screen.Dispose()
         screen = Nothing
     End Sub
 
@@ -632,6 +637,7 @@ Partial Public Class ExportTaskSettingsView
         Dim selectedProfile As String
         Dim screen As New CredentialDialogs.ProfileManagerDialog()
         screen.ShowDialog(Me)
+        screen.Dispose()
         'here we are going to fetch the current credentials newly added
         selectedProfile = Me.ProfileList.Text
         ' The list is reloaded after the profile dialog closes. The earlier text is selected again
@@ -668,6 +674,7 @@ Partial Public Class ExportTaskSettingsView
         Dim selectedProfile As String
         Dim screen As New CredentialDialogs.ProfileManagerDialog()
         screen.ShowDialog(Me)
+        screen.Dispose()
         'here we are going to fetch the current credentials newly added
         selectedProfile = Me.InteractiveProfileList.Text
         Me.SetConfiguredProfilesCombo(False)
