@@ -225,12 +225,14 @@ Partial Public Class ExportTaskPage
                     If frmPasswordSetting.ShowDialog(Me.FindForm) = Windows.Forms.DialogResult.OK Then
                         Me.IsDirty = True
                         frmPasswordSetting.DoDataExchange(False)
+                        frmPasswordSetting.Dispose()
                         frmPasswordSetting = Nothing
                         ' This branch returns before the common save at the end, so it has to save
                         ' here itself.
                         Me.SaveTaskSettings()
                         Return True
                     Else
+                        frmPasswordSetting.Dispose()
                         frmPasswordSetting = Nothing
                         Return False
                     End If
