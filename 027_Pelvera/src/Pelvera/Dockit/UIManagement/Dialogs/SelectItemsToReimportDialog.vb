@@ -257,8 +257,26 @@ Friend Class SelectItemsToReimportDialog
             g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
             g.DrawImage(bitmap, New Rectangle(Point.Empty, size))
         End Using
-        Return Icon.FromHandle(resizedBitmap.GetHicon())
+        Dim hIcon As IntPtr = resizedBitmap.GetHicon()
+        resizedBitmap.Dispose()
+        Return Icon.FromHandle(hIcon)
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
+    Private Sub SelectItemsToReimportDialog_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        If _icon IsNot Nothing Then
+            Dim hIcon As IntPtr = _icon.Handle
+            _icon.Dispose()
+            Try
+                DestroyIcon(hIcon)
+            Catch ex As DllNotFoundException
+                ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+            Catch ex As EntryPointNotFoundException
+            End Try
+            _icon = Nothing
+        End If
+    End Sub
 
 #End Region
 
