@@ -209,9 +209,27 @@ Friend Class ReimportContentDialog
         End Using
         ' FromHandle is Shared, so calling it through the Nothing-valued variable needs no
         ' instance.
-        icon = icon.FromHandle(bitmap.GetHicon)
+        Dim hIcon As IntPtr = bitmap.GetHicon
+        bitmap.Dispose()
+        icon = icon.FromHandle(hIcon)
         Return icon
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
+    Private Sub ReimportContentDialog_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        If m_fileStatusIcon IsNot Nothing Then
+            Dim hIcon As IntPtr = m_fileStatusIcon.Handle
+            m_fileStatusIcon.Dispose()
+            Try
+                DestroyIcon(hIcon)
+            Catch ex As DllNotFoundException
+                ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+            Catch ex As EntryPointNotFoundException
+            End Try
+            m_fileStatusIcon = Nothing
+        End If
+    End Sub
 
 #End Region
 #Region "Private Member"
