@@ -42,7 +42,9 @@ Partial Public Class SettingsCopierDialog
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.QueryTypePictureBox.Image = New System.Drawing.Icon(System.Drawing.SystemIcons.Question, 16, 16).ToBitmap
+        Using questionIcon As New System.Drawing.Icon(System.Drawing.SystemIcons.Question, 16, 16)
+            Me.QueryTypePictureBox.Image = questionIcon.ToBitmap
+        End Using
     End Sub
 End Class
 End Namespace
