@@ -12,7 +12,9 @@ Public Class SettingsCopierDialog
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.QueryTypePictureBox.Image = (New Icon(System.Drawing.SystemIcons.Question, 16, 16)).ToBitmap()
+        Using questionIcon As New Icon(System.Drawing.SystemIcons.Question, 16, 16)
+            Me.QueryTypePictureBox.Image = questionIcon.ToBitmap()
+        End Using
 
     End Sub
 
