@@ -86,6 +86,7 @@ Public Class ColumnManagerDialog
                 End If
             Next
         End If
+        dialog.Dispose()
     End Sub
 
     Private Sub ColumnManagerDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -137,6 +138,7 @@ Public Class ColumnManagerDialog
                 End If
             Next
         End If
+        dialog.Dispose()
     End Sub
 
 End Class
