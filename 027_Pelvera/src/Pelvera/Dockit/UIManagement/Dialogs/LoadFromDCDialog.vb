@@ -154,6 +154,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Dim profileDialog As ProfileManagerDialog
             profileDialog = New ProfileManagerDialog()
             Call profileDialog.ShowDialog(Me)
+            profileDialog.Dispose()
             ' Reloads after the manager closes so added or removed profiles appear; the selection
             ' returns to the empty entry.
             LoadProfiles()
