@@ -127,6 +127,7 @@ Public Class LoadFromDCDialog
     Private Sub cmdBrowse_Click(sender As Object, e As EventArgs) Handles cmdBrowse.Click
         Dim dialog As New ProfileManagerDialog
         dialog.ShowDialog(Me)
+        dialog.Dispose()
         LoadProfiles()
     End Sub
     Private Sub LoadProfiles()
