@@ -404,10 +404,10 @@ Public Class RuleEditorForm
             Else
 
                 Dim dtval As Date = Nothing
-                ' Any value that parses as a date in the current culture goes into the expression
-                ' as MM/dd/yyyy, whatever the field. The display text keeps what the user typed.
+                ' A value from the date picker (a date field) goes into the expression as
+                ' MM/dd/yyyy. The display text keeps what the user typed.
                 ' The "/" in this format is replaced by the culture's date separator.
-                If Date.TryParse(textvalue, dtval) Then
+                If Not ValueText.Visible AndAlso Date.TryParse(textvalue, dtval) Then
                     strFilterValue = String.Concat(strText, FilterConstants.Space, selectedLiatItem.ToString, FilterConstants.Space, OperatorCombo.Text, FilterConstants.Space, dtval.ToString("MM/dd/yyyy"), FilterConstants.SingleQoutes)
                     strFilterText = String.Concat(strText, FilterConstants.Space, selectedLiatItem.ToString, FilterConstants.Space, OperatorCombo.Text, FilterConstants.Space, textvalue, FilterConstants.SingleQoutes)
 
