@@ -525,12 +525,11 @@ Partial Public Class RuleEditorForm
                 itemInternalRule = operationType & ResourceStrings.DateRangeRulePrefix & fieldItem.ToFieldReference() & ResourceStrings.LikeOperator & StringFormat.Quotes(ResourceStrings.RangeStartMarker & value & ResourceStrings.RangeEndMarker) & ResourceStrings.RangeFieldSeparator & fieldItem.ToFieldReference() & ResourceStrings.RangeEqualsOperator & StringFormat.Quotes(value) & ResourceStrings.RangeOrSeparator & fieldItem.ToFieldReference() & ResourceStrings.LikeOperator & StringFormat.Quotes(ResourceStrings.Wildcard & value & ResourceStrings.Wildcard) & ResourceStrings.CloseBracket
                 itemDisplayRule = operationType & ResourceStrings.RuleFieldPrefix & fieldItem.ToString() & ResourceStrings.RuleOperatorSeparator & OperatorCombo.Text & ResourceStrings.RuleValueSeparator & StringFormat.Quotes(value)
             Else
-                ' Any other operator is tried as a date first. A value that parses under the
-                ' current culture is written in InternalDateFormat in the internal rule, while the
-                ' display keeps the typed text. This also applies to text fields when the entry
-                ' happens to read as a date.
+                ' Any other operator tries the value of a date field as a date first. A value that
+                ' parses under the current culture is written in InternalDateFormat in the
+                ' internal rule, while the display keeps the typed text.
                 date_time = DateTime.MinValue
-                If DateTime.TryParse(value, date_time) Then
+                If fieldItem.FieldType = ResourceStrings.DateTimeFieldType AndAlso DateTime.TryParse(value, date_time) Then
                     itemInternalRule = operationType & ResourceStrings.RuleFieldPrefix & fieldItem.ToFieldReference() & ResourceStrings.RuleOperatorSeparator & OperatorCombo.Text & ResourceStrings.DateValueOpen & date_time.ToString(ResourceStrings.InternalDateFormat) & ResourceStrings.DateValueClose
                     itemDisplayRule = operationType & ResourceStrings.RuleFieldPrefix & fieldItem.ToString() & ResourceStrings.RuleOperatorSeparator & OperatorCombo.Text & ResourceStrings.DateValueOpen & value & ResourceStrings.DateValueClose
                 ElseIf fieldItem.DisplayName = ResourceStrings.LocationField Or fieldItem.FieldType = ResourceStrings.NumberFieldType Or fieldItem.FieldType = ResourceStrings.IntegerFieldType Then
