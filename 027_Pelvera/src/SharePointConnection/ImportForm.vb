@@ -1738,10 +1738,9 @@ Public Class ImportForm
                     ' And evaluates both TryParse calls every time; the numeric path is taken only
                     ' when both succeed.
                     If Double.TryParse(txt_x, NumberStyles.Any, CultureInfo.CurrentCulture, dbl_x) And Double.TryParse(txt_y, NumberStyles.Any, CultureInfo.CurrentCulture, dbl_y) Then
-                        ' The sign of the rounded difference. 2.5 against 1 gives Round(1.5) = 2,
-                        ' but 1.2 against 1.4 gives Round(-0.2) = 0, so values less than half a
-                        ' unit apart compare as equal.
-                        result = Math.Sign(Math.Round(dbl_x - dbl_y))
+                        ' CompareTo orders the values exactly: 1.2 against 1.4 gives a negative
+                        ' result.
+                        result = dbl_x.CompareTo(dbl_y)
                     Else
                         result = 0
                     End If
