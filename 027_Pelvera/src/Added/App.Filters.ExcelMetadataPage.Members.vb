@@ -53,8 +53,8 @@ Namespace ImportModel
     Public Class MetadataFileMove
         Public Property MoveFilePost As FileMoveConstants.MoveOptions
         Public Property TargetLocation As String = ""
-        ' The page keeps it in a Boolean (its MoveFilename) and writes it back unchanged.
-        Public Property TargetFileName As Boolean
+        ' The page keeps it in its MoveFilename and writes it back unchanged.
+        Public Property TargetFileName As String = ""
         Public Property DeleteIfExists As Boolean = True
     End Class
 
