@@ -519,10 +519,10 @@ Public Class UpdateConditionsDialog
                 displayString = strAndOr & Constants.ContextLeftBrackets & fieldInfo.ToString() & Constants.ContextRightBrackets & OperatorCombo.Text & Constants.ContextSingleQuote & StringFormat.Quotes(displayValueString)
             Else
                 Dim parsedDate As DateTime = DateTime.MinValue
-                ' Any value that parses as a date is stored in Constants.ISO8601DateFormat,
-                ' whatever the field type, while the display keeps the typed text. The text and
-                ' quoting branches below apply only to values that do not parse as a date.
-                If DateTime.TryParse(displayValueString, parsedDate) Then
+                ' A date field's value that parses as a date is stored in
+                ' Constants.ISO8601DateFormat, while the display keeps the typed text. The text
+                ' and quoting branches below apply to every other value.
+                If (fieldInfo.FieldType = FieldType.DateTime OrElse fieldInfo.FieldType = FieldType.DisplayDateTime) AndAlso DateTime.TryParse(displayValueString, parsedDate) Then
                     internalString = strAndOr & Constants.ContextLeftBrackets & fieldInfo.InternalName & Constants.ContextRightBrackets & OperatorCombo.Text & Constants.ContextStartQuote & parsedDate.ToString(Constants.ISO8601DateFormat) & Constants.ContextEndQuote
                     displayString = strAndOr & Constants.ContextLeftBrackets & fieldInfo.ToString & Constants.ContextRightBrackets & OperatorCombo.Text & Constants.ContextStartQuote & displayValueString & Constants.ContextEndQuote
                 ElseIf fieldInfo.FieldName = DisplayText.Name Or fieldInfo.FieldType = FieldType.SingleLineText Or fieldInfo.FieldType = ContentTypeText.RichText Then
