@@ -874,10 +874,10 @@ Friend Class ExportRulesPage
 
             Else
                 datefromstr = Nothing
-                ' Any value DateTime.TryParse accepts takes this branch, whatever the field type.
-                ' The internal text uses the esb format, while the display text keeps the text as
-                ' typed.
-                If DateTime.TryParse(sValue, datefromstr) Then
+                ' A value of a date field (type efv) that DateTime.TryParse accepts takes this
+                ' branch. The internal text uses the esb format, while the display text keeps the
+                ' text as typed.
+                If ObjTaskField.FieldType = ReportStrings.efv() AndAlso DateTime.TryParse(sValue, datefromstr) Then
                     Fieldvalue = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToQualifiedName(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.esa(), datefromstr.ToString(ReportStrings.esb()), ReportStrings.eda())
                     valuerule = String.Concat(eArg, ReportStrings.dbp(), ObjTaskField.ToString(), ReportStrings.ehg(), OperatorCombo.Text, ReportStrings.esa(), sValue, ReportStrings.eda())
                 ElseIf ObjTaskField.DisplayName = ReportStrings.esc() Or ObjTaskField.FieldType = ReportStrings.ebi() Or ObjTaskField.FieldType = ReportStrings.ebj() Then
