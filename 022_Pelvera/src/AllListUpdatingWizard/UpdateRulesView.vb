@@ -751,11 +751,11 @@ Friend Class UpdateRulesView
                 internalString = literal + My.Resources.beforesource + selectedItem.ToString() + My.Resources.afterSource _
                     + OperatorCombo.Text + My.Resources.argumentsplitter + StringFormat.Quotes(sValue)
             Else
-                ' The date test runs first for every remaining field. Any value DateTime.TryParse
-                ' accepts under the current culture is written as a date, whatever the field's
-                ' type.
+                ' The date test runs first for the date fields (those that get the date picker).
+                ' A value DateTime.TryParse accepts under the current culture is written as a date.
                 parsedDate = DateTime.MinValue
-                If DateTime.TryParse(sValue, parsedDate) Then
+                If (selectedItem.DisplayName.ToLower = My.Resources.ModifiedDisplay OrElse selectedItem.DisplayName.ToLower = My.Resources.CreatedDisplay OrElse selectedItem.DataType = My.Resources.DateTime) _
+                        AndAlso DateTime.TryParse(sValue, parsedDate) Then
                     ' The internal form uses the parsed date in the DateFormat resource pattern.
                     ' The shown form keeps the text as typed.
                     valuesString = literal + My.Resources.beforesource + selectedItem.ToInternalExpression() + My.Resources.afterSource _
