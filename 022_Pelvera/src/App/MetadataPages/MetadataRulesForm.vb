@@ -765,11 +765,11 @@ Friend Class MetadataRulesForm
                 DisplayString = sImage & MessageText.RuleStart() & objCmbItem.ToString() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.ValueSeparator() & ValueFormatter.Format(value1)
 
             Else
-                ' Any value that Date.TryParse accepts under the current culture takes this date
-                ' branch, whatever the field type. The stored date uses DateFormat, while the
-                ' display keeps the typed text.
+                ' A date field's value (the fields that get the date picker) that Date.TryParse
+                ' accepts under the current culture takes this date branch. The stored date uses
+                ' DateFormat, while the display keeps the typed text.
                 Dim _date_out As Date = Date.MinValue
-                If Date.TryParse(value1, _date_out) Then
+                If (objCmbItem.DisplayName.ToLower() = MessageText.DateFieldKey1() OrElse objCmbItem.DisplayName.ToLower() = MessageText.DateFieldKey2() OrElse objCmbItem.DataType = MessageText.DateType()) AndAlso Date.TryParse(value1, _date_out) Then
 
                     Quotationstring = sImage & MessageText.RuleStart() & objCmbItem.InternalText() & MessageText.RuleMiddle() & Me.OperatorCombo.Text & MessageText.DateRuleStart() & _date_out.ToString(MessageText.DateFormat()) & MessageText.DateRuleEnd()
 
