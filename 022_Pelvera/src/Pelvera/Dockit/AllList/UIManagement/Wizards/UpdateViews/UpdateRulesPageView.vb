@@ -596,11 +596,10 @@ exitloop:
                     displayValue = strAndOr & Resources.WhiteSpace & columnName.ToString() & Resources.OperatorWhiteSpace & OperatorCombo.Text & Resources.ValueWhiteSpace & StringFormat.Quotes(strValue)
                 Else
                     Dim dateValue As DateTime = Nothing
-                    ' Any value that parses as a date under the current culture becomes a date
-                    ' literal, whatever the field type. The internal text uses
-                    ' Resources.DateFormat and the display keeps the value as typed. For example,
-                    ' "3/4/2021" typed into a single-line field is stored as a date.
-                    If (DateTime.TryParse(strValue, dateValue)) Then
+                    ' A date field's value (the fields that get the date picker) that parses as a
+                    ' date under the current culture becomes a date literal. The internal text uses
+                    ' Resources.DateFormat and the display keeps the value as typed.
+                    If (columnName.FieldName.ToLower() = LastModifiedDate OrElse columnName.FieldName.ToLower() = CreatedOn OrElse columnName.FieldType = DateAndTimeType) AndAlso DateTime.TryParse(strValue, dateValue) Then
                         internalValue = strAndOr & Resources.WhiteSpace & columnName.InternalName() & Resources.OperatorWhiteSpace & OperatorCombo.Text & Resources.HashOperator & dateValue.ToString(Resources.DateFormat) & Resources.HashEndOperator
                         displayValue = strAndOr & Resources.WhiteSpace & columnName.ToString() & Resources.OperatorWhiteSpace & OperatorCombo.Text & Resources.HashOperator & strValue & Resources.HashEndOperator
 
