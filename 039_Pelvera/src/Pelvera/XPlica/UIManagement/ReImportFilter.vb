@@ -363,8 +363,9 @@ Public Class ReImportFilter
     Private Sub ShowSelectFailedItemsDialog(ByVal selectedSourceIndex As String, ByVal sourcePath As String,
                                                  ByVal destinationPath As String, ByVal completedText As String,
                                                  ByVal errorsText As String, ByVal uncomplete As String)
-        Dim selectFailedItems As New FailedItemsDialog(_taskType, _taskSettings, selectedSourceIndex, sourcePath, destinationPath, completedText, errorsText, uncomplete)
-        selectFailedItems.ShowDialog()
+        Using selectFailedItems As New FailedItemsDialog(_taskType, _taskSettings, selectedSourceIndex, sourcePath, destinationPath, completedText, errorsText, uncomplete)
+            selectFailedItems.ShowDialog()
+        End Using
     End Sub
 
 
@@ -435,9 +436,27 @@ Public Class ReImportFilter
             graphic.DrawImage(sourceImage, New Rectangle(Point.Empty, iconSize))
         End Using
         ' An Icon made by Icon.FromHandle does not own the handle from GetHicon, so disposing the
-        ' Icon does not destroy that handle.
-        Return Icon.FromHandle(dest.GetHicon)
+        ' Icon does not destroy that handle; the Disposed handler below destroys it.
+        Dim hIcon As IntPtr = dest.GetHicon
+        dest.Dispose()
+        Return Icon.FromHandle(hIcon)
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
+    Private Sub ReImportFilter_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        If _icon IsNot Nothing Then
+            Dim hIcon As IntPtr = _icon.Handle
+            _icon.Dispose()
+            Try
+                DestroyIcon(hIcon)
+            Catch ex As DllNotFoundException
+                ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+            Catch ex As EntryPointNotFoundException
+            End Try
+            _icon = Nothing
+        End If
+    End Sub
 
     ''' <summary>
     ''' Occurs when AddRow To  DatagridView
