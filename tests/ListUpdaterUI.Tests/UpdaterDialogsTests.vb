@@ -32,6 +32,7 @@ Public Class UpdaterDialogsTests
         _server = New SharePointServer.StandInServer(New SharePointServer.ServerOptions With {.Port = port, .Root = Path.Combine(_root, "store"), .Version = "14.0.0.7015"})
         Dim projects As StoreList = SiteStore.CreateList(SiteStore.EnsureWeb(_siteUrl, "Updater", "TEST\admin"), "Projects", 100)
         projects.Fields.Add("<Field ID=""{" & Guid.NewGuid().ToString() & "}"" Name=""DueDate"" StaticName=""DueDate"" DisplayName=""Due Date"" Type=""DateTime"" SourceID=""{" & projects.Id.ToString() & "}"" />")
+        projects.Fields.Add("<Field ID=""{" & Guid.NewGuid().ToString() & "}"" Name=""Budget"" StaticName=""Budget"" DisplayName=""Budget"" Type=""Number"" SourceID=""{" & projects.Id.ToString() & "}"" />")
         projects.Save()
         System.IO.File.WriteAllText(Path.Combine(SiteStore.HostFolder("127.0.0.1"), SharePointServer.Authenticator.AccountsFile), _
             New JArray(New JObject(New JProperty("LoginName", "TEST\admin"), New JProperty("Password", "admin-pw"), New JProperty("Provider", "windows"))).ToString())
@@ -93,6 +94,25 @@ Public Class UpdaterDialogsTests
         Assert.Contains("DueDate", rule.InternalRule)
         Assert.Contains(OperatorText.GreaterThan, rule.InternalRule)
         Assert.True(task.UpdateRuleSettings.ApplyImportCondition)
+    End Sub
+
+    ''' <summary>A number column's condition keeps the number typed: 1.5 also reads as a date, but only a date column's value is stored as one.</summary>
+    <Fact>
+    Public Sub ANumberConditionThatAlsoReadsAsADateKeepsTheNumber()
+        Dim task As New TaskSettings()
+        Using dialog As New UpdateConditionsDialog(task, ConnectList(), Constants.MappingView, New NetworkCredential("admin", "admin-pw", "TEST"))
+            dialog.Show()
+            WaitFor(Function() dialog.gcbFieldcombo.Items.Count > 1)
+            dialog.gcbFieldcombo.SelectedIndex = Enumerable.Range(0, dialog.gcbFieldcombo.Items.Count).First(Function(i) CType(dialog.gcbFieldcombo.Items(i), Pelvera.Dockit.AllList.UIManagement.FieldInfo).FieldInternalName = "Budget")
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dialog.gcbFieldcombo, New Object() {EventArgs.Empty})
+            dialog.OperatorCombo.SelectedItem = OperatorText.GreaterThanOrEquals
+            dialog.ValueText.Text = "1.5"
+            dialog.AndToFilterButton.PerformClick()
+            dialog.OKButton.PerformClick()
+        End Using
+        Dim rule As UpdateRules = Assert.Single(task.metadataRules)
+        Assert.Contains("Budget", rule.InternalRule)
+        Assert.Contains("1.5", rule.InternalRule)
     End Sub
 
     <Fact>
