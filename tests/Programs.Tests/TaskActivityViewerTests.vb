@@ -136,8 +136,8 @@ Public Class TaskActivityViewerTests
             window.ShowDialog()
         End Using
 
-        ' The summary page is never created by the viewer's constructor (first commit): no tab for it.
-        Assert.Equal({"constTaskStatistics", "constErrored", "constConflict", "constTaskSettings", "constResolutionTips"}, tabs)
+        ' The viewer's pages in its constructor's order, the summary page second.
+        Assert.Equal({"constTaskStatistics", "constSummary", "constErrored", "constConflict", "constTaskSettings", "constResolutionTips"}, tabs)
         ' Status | objects | files | versions | locations: the two files imported into the one library, then the sources' totals.
         Assert.Equal({"Imported|2|2||1", "Errors|0|0||0", "Ignored|0|0||0", "Total|2|2||1"}, statistics.ToArray())
         ' Save writes the task result sheet (the run leaves no task-result XML: its fetch error row).
@@ -179,7 +179,7 @@ Public Class TaskActivityViewerTests
                     Dim pages As TabControl = CType(window.Controls.Find("TaskActivityPageContainer", True)(0), TabControl)
                     If ticks = 2 Then
                         ' The detailed page loads when its tab is chosen.
-                        pages.SelectedIndex = 2
+                        pages.SelectedIndex = 3
                         Return
                     End If
                     Dim rows As List(Of String) = RowTexts(AllGrids(pages.SelectedTab).First())
@@ -200,6 +200,48 @@ Public Class TaskActivityViewerTests
         Assert.Equal(3, withoutErrors.Count)
         Assert.DoesNotContain(withoutErrors, Function(row) row.Contains("failed.txt"))
         Assert.Contains(withoutErrors, Function(row) row.Contains("skipped.txt"))
+    End Sub
+
+    ''' <summary>
+    ''' Save writes the task result workbook when the run's library check in its task result file carries no required
+    ''' or actual name (both attributes are optional: the report shows them blank).
+    ''' </summary>
+    <Fact>
+    Public Sub SaveWritesTheTaskResultWhoseLibraryCheckHasNoNames()
+        Dim logFolder As String = Path.Combine(_root, "run") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(logFolder)
+        Call New Xml.Linq.XElement("TaskResult", New Xml.Linq.XElement("LibraryPathVerification",
+            New Xml.Linq.XAttribute("ConnectedDashedName", "true"), New Xml.Linq.XAttribute("CreatedDashedName", "1"),
+            New Xml.Linq.XAttribute("ExisitingDashedName", "true"), New Xml.Linq.XAttribute("LibraryExistingDashedName", "Yes"),
+            New Xml.Linq.XAttribute("LibraryCreatedDashedName", "No"))).Save(logFolder & "DashedTaskResult")
+
+        Dim run As New ActivityExport.ActivityLogItem(TaskName, TaskTypeValue.DocumentMigration, "10:00", "10:01", "0:01", String.Empty, logFolder)
+        Dim viewer As New Pelvera.Dockit.UIManagement.TaskActivityViewer(TaskName, TaskTypeValue.DocumentMigration)
+        Dim workbook As String = Path.Combine(_root, "results.xlsx")
+        Dim saved As Boolean = False
+        Dim ticks As Integer = 0
+        Using window As New CredentialDialogs.TaskActivityForm(run, viewer), timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick,
+                Sub()
+                    If Not window.Visible OrElse saved Then Return
+                    ticks += 1
+                    If ticks > 60 Then window.DialogResult = DialogResult.Abort : Return
+                    If ticks = 1 Then
+                        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
+                        Return
+                    End If
+                    If Application.OpenForms.Cast(Of Form)().Any(Function(open) open.GetType().Name = "ProcessStatusDialog") Then Return
+                    saved = True
+                    CallByName(viewer, "Serialize", CallType.Method, "constTaskStatistics", workbook)
+                    window.DialogResult = DialogResult.Cancel
+                End Sub
+            timer.Start()
+            window.ShowDialog()
+        End Using
+
+        Assert.True(saved)
+        Assert.True(System.IO.File.Exists(workbook))
+        Assert.Equal({"SheetName"}, Pelvera.Windows.Application.Data.OpenXmlManager.Getsheets(workbook).ToArray())
     End Sub
 
     Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)

@@ -72,12 +72,14 @@ Partial Public Class ExportTaskSettingsView
         ' Initialize replace them with the navigator's copy.
         Me.mTaskSettings = TaskSettings
         Me.InitializeComponent()
+        Me.currentScheduleGroup = grpScheduleDaily
         Me.SetDateTimePickerFormat()
     End Sub
 
     Friend Sub New(ByVal TaskSettings As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings)
         Me.mTaskSettings = TaskSettings
         Me.InitializeComponent()
+        Me.currentScheduleGroup = grpScheduleDaily
         Me.SetDateTimePickerFormat()
     End Sub
     Private loadedTaskName As String = ""
@@ -88,10 +90,10 @@ Partial Public Class ExportTaskSettingsView
     Private LoadTaskOptions As Boolean = False
     Private mTaskSettings As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
     ''' <summary>
-    ''' Field initializers run before the constructor calls InitializeComponent, so this starts as
-    ''' Nothing. ShowSchedulePanel checks for Nothing before hiding the previous group.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent. ShowSchedulePanel
+    ''' checks for Nothing before hiding the previous group.
     ''' </summary>
-    Private currentScheduleGroup As GroupBox = grpScheduleDaily
+    Private currentScheduleGroup As GroupBox
     ''' <summary>
     ''' The run-as value at load time. ValidateTaskInput compares against it to decide whether to
     ''' ask for the password.
@@ -319,10 +321,12 @@ Partial Public Class ExportTaskSettingsView
                 If screen2.ShowDialog(Me.FindForm) = Windows.Forms.DialogResult.OK Then
                     Me.IsDirty = True
                     screen2.DoDataExchange(False)
+                    screen2.Dispose()
                     screen2 = Nothing
                     Me.PersistTaskSettings()
                     Return True
                 Else
+                    screen2.Dispose()
                     screen2 = Nothing
                     Return False
                 End If
@@ -555,6 +559,7 @@ Partial Public Class ExportTaskSettingsView
             Me.mTaskSettings.ScheduleSettings.HasPasswordChanged = True
             screen.DoDataExchange(False)
         End If
+        screen.Dispose()
         screen = Nothing
 
     End Sub
@@ -568,6 +573,7 @@ Partial Public Class ExportTaskSettingsView
             screen.DoDataExchange(False)
             Me.DisplayScheduleDescription()
         End If
+        screen.Dispose()
         screen = Nothing
     End Sub
 
@@ -580,6 +586,7 @@ Partial Public Class ExportTaskSettingsView
             screen.DoDataExchange(False)
             Me.DisplayScheduleDescription()
         End If
+        screen.Dispose()
         screen = Nothing
     End Sub
 
@@ -630,6 +637,7 @@ Partial Public Class ExportTaskSettingsView
         Dim selectedProfile As String
         Dim screen As New CredentialDialogs.ProfileManagerDialog()
         screen.ShowDialog(Me)
+        screen.Dispose()
         'here we are going to fetch the current credentials newly added
         selectedProfile = Me.ProfileList.Text
         ' The list is reloaded after the profile dialog closes. The earlier text is selected again
@@ -666,6 +674,7 @@ Partial Public Class ExportTaskSettingsView
         Dim selectedProfile As String
         Dim screen As New CredentialDialogs.ProfileManagerDialog()
         screen.ShowDialog(Me)
+        screen.Dispose()
         'here we are going to fetch the current credentials newly added
         selectedProfile = Me.InteractiveProfileList.Text
         Me.SetConfiguredProfilesCombo(False)

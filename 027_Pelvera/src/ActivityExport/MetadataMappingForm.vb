@@ -58,8 +58,9 @@ Namespace ActivityExport
                 Case UiText.LoadDestinationUsers()
                     statusUpdater.MarqueeStyle = True
                     Try
-                        Dim rootEntry As New DirectoryEntry() With {.Path = UiText.ADSIObjectPath()}
+                        Using rootEntry As New DirectoryEntry() With {.Path = UiText.ADSIObjectPath()}
                         For Each child As DirectoryEntry In rootEntry.Children
+                        Using child
                             ' The compare is case-sensitive, and only children of that schema
                             ' class are added.
                             If String.Compare(child.SchemaClassName, UiText.ComputerSchemaName(), False) = 0 Then
@@ -68,7 +69,9 @@ Namespace ActivityExport
                                 DomainUserObjects.Add(child.Name)
                                 statusUpdater.OnProcessStatusUpdate(UiText.DomainComputerNamesLoaded(), 100)
                             End If
+                        End Using
                         Next
+                        End Using
                     Catch ex As ApplicationException
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.NoDomainUserFound(), UiText.ErrorCode(), ex.Message)
                     Catch ex As Exception
@@ -94,9 +97,11 @@ Namespace ActivityExport
                         Dim destUsers As SiteDataResult = targetSourceUser.GetSiteData(TrgtUserCredential, upDefinition, Nothing)
                         ' Old rows are cleared before the request runs, so a failed load leaves
                         ' the list empty rather than showing the previous site's users.
-                        DestinationUsersListView.BeginUpdate()
-                        DestinationUsersListView.Items.Clear()
-                        DestinationUsersListView.EndUpdate()
+                        Me.Invoke(New MethodInvoker(Sub()
+                                                        DestinationUsersListView.BeginUpdate()
+                                                        DestinationUsersListView.Items.Clear()
+                                                        DestinationUsersListView.EndUpdate()
+                                                    End Sub))
                         ' The final True separates the user load from the permission-level load
                         ' below, which passes False with the same definition type.
                         Dim obj2rud As New ListViewLoader(destUsers.GetUrl(), destUsers.GetWebInfo().GetFamily(), DefinitionInfo.DefinitionType.[User], Me, DestinationUsersListView, True)
@@ -127,9 +132,11 @@ Namespace ActivityExport
                         End If
                         Dim destPerm As SiteDataResult = targetSourcePermission.GetSiteData(TrgtUserCredential, upDefinition, Nothing)
 
-                        DestinationPermissionListView.BeginUpdate()
-                        DestinationPermissionListView.Items.Clear()
-                        DestinationPermissionListView.EndUpdate()
+                        Me.Invoke(New MethodInvoker(Sub()
+                                                        DestinationPermissionListView.BeginUpdate()
+                                                        DestinationPermissionListView.Items.Clear()
+                                                        DestinationPermissionListView.EndUpdate()
+                                                    End Sub))
                         Dim obj As New ListViewLoader(destPerm.GetUrl(), destPerm.GetWebInfo().GetFamily(), DefinitionInfo.DefinitionType.[User], Me, DestinationPermissionListView, False)
                         targetSourcePermission.ProcessRequest(RequestType.LoadPermissionLevels, obj, True, "")
 
@@ -247,9 +254,9 @@ Namespace ActivityExport
                             For Each mp As MappingPermissions In CurrentPermissionsMapping.PermissionsMapping.PermissionsList
                                 UpsertPermissionRow(mp.Source, mp.Destination)
                             Next
-                            IsLoading = False
-                            chkMapDependents.Checked = CurrentPermissionsMapping.IsMapDependents()
                             IsLoading = True
+                            chkMapDependents.Checked = CurrentPermissionsMapping.IsMapDependents()
+                            IsLoading = False
                         Case 4
                             ShowWizardPage(5)
                             ' A fresh converter is created on every selection, so nothing from the

@@ -142,7 +142,7 @@ Partial Friend Class CredentialsPage
         End If
 
         ' Only the profile name is required here, so an empty password passes this check.
-        If SpecifiedCredentialRadioButton.Checked AndAlso ProfileList.Text = String.Empty Then
+        If SpecifiedCredentialRadioButton.Checked AndAlso Trim(ProfileList.Text) = String.Empty Then
             SetErrorMessage(ProfileList, ResourceStrings.ProfileRequiredMessage())
             If ProfileList.CanFocus Then
                 ProfileList.Focus()
@@ -213,6 +213,7 @@ Partial Friend Class CredentialsPage
     Private Sub ProfileManagerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
         Dim ProfileForm As New ProfileDialog
         ProfileForm.ShowDialog(Me)
+        ProfileForm.Dispose()
         ' The dialog may add or remove profiles, so the list is reloaded after it closes.
         BindProfiles()
         UpdateDirtyState(True)

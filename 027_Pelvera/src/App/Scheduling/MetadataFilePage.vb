@@ -827,9 +827,9 @@ Public Class MetadataFilePage
             Me.cmdClear.Enabled = True
 
             Me.cmdViewExtractedMetadata.Enabled = MetadataAvailable
-            ' Unchecking while suppressEvents is True leaves the chosen file and its columns in
-            ' place.
-            Me.UseBatchFileAsMetadataCheckBox.Checked = False
+            ' Ticked only when the chosen file is the batch metadata file, as TextChanged set it.
+            ' Set while suppressEvents is True, so the chosen file and its columns stay in place.
+            Me.UseBatchFileAsMetadataCheckBox.Checked = (taskSettings.GetBatchSettings().GetMetadataFilePath() = txtFileName.Text)
             Me.DateFormatPanel.Enabled = MetadataAvailable
             ClearError(Me.txtFileName)
         Catch ex As Exception
@@ -902,6 +902,7 @@ Public Class MetadataFilePage
             frmData.PagewiseReader = Me.taskSettings
             frmData.m_tasksettings = Me.taskSettings
             frmData.ShowDialog()
+            frmData.Dispose()
             frmData = Nothing
         End If
         Me.FindForm().Refresh()
@@ -972,11 +973,14 @@ Public Class MetadataFilePage
                 If taskSettings.GetBatchSettings().GetMetadataFilePath() = txtFileName.Text Then
                     Me.txtFileName.ForeColor = Color.Gray
                     ' If this changes the checkbox while suppressEvents is False, its
-                    ' CheckedChanged handler runs. Unchecking there empties the file name and
-                    ' clears all content.
+                    ' CheckedChanged handler runs. The unchecking below is done with events
+                    ' suppressed, so the typed name and the content stay.
                     Me.UseBatchFileAsMetadataCheckBox.Checked = True
                 Else
+                    Dim wasSuppressed As Boolean = suppressEvents
+                    suppressEvents = True
                     Me.UseBatchFileAsMetadataCheckBox.Checked = False
+                    suppressEvents = wasSuppressed
                     Me.txtFileName.ForeColor = Color.Black
                 End If
                 Exit Sub
@@ -1008,7 +1012,10 @@ Public Class MetadataFilePage
                 Me.txtFileName.ForeColor = Color.Gray
                 Me.UseBatchFileAsMetadataCheckBox.Checked = True
             Else
+                Dim wasSuppressed As Boolean = suppressEvents
+                suppressEvents = True
                 Me.UseBatchFileAsMetadataCheckBox.Checked = False
+                suppressEvents = wasSuppressed
                 Me.txtFileName.ForeColor = Color.Black
             End If
         Catch ex As Exception

@@ -284,14 +284,15 @@ Public Class TaskSettingsView
             ' saves through Update and returns, and Update applies the same in-progress reset that
             ' appears below.
             If txtRunAs.Text.Trim <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
-                Dim f As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                If f.ShowDialog(CType(Me.FindForm(), IWin32Window)) <> DialogResult.OK Then
-                    Return False
-                Else
-                    IsDirty = True
-                    Update()
-                    Return True
-                End If
+                Using f As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                    If f.ShowDialog(CType(Me.FindForm(), IWin32Window)) <> DialogResult.OK Then
+                        Return False
+                    Else
+                        IsDirty = True
+                        Update()
+                        Return True
+                    End If
+                End Using
             End If
         End If
 
@@ -760,6 +761,7 @@ Public Class TaskSettingsView
             Me.Refresh()
             IsDirty = True
         End If
+        f.Dispose()
     End Sub
 
     Private Sub cmdAdvanced_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdvanced.Click
@@ -771,6 +773,7 @@ Public Class TaskSettingsView
             scheduleOptions.DoDataExchange(False)
             DisplayScheduleDescription()
         End If
+        scheduleOptions.Dispose()
         scheduleOptions = Nothing
     End Sub
 
@@ -782,6 +785,7 @@ Public Class TaskSettingsView
             selectMonths.DoDataExchange(False)
             DisplayScheduleDescription()
         End If
+        selectMonths.Dispose()
         selectMonths = Nothing
     End Sub
 
@@ -1441,6 +1445,7 @@ Public Class TaskSettingsView
         Else
             selectedProfileName = Me.ProfileList.Text
         End If
+        manager.Dispose()
         ' LoadProfiles resets all three lists to their first item. Only this button's list is
         ' reselected here, and the other two fall back to index 0.
         LoadProfiles()
@@ -1457,6 +1462,7 @@ Public Class TaskSettingsView
         Else
             selectedProfileName = Me.SourceProfileList.Text
         End If
+        manager.Dispose()
         LoadProfiles()
         FindAndSelectProfile(Me.SourceProfileList, selectedProfileName)
         Me.ClearError()
@@ -1471,6 +1477,7 @@ Public Class TaskSettingsView
         Else
             selectedProfileName = Me.DestinationProfileList.Text
         End If
+        manager.Dispose()
         LoadProfiles()
         FindAndSelectProfile(Me.DestinationProfileList, selectedProfileName)
         Me.ClearError()
@@ -1505,6 +1512,7 @@ Public Class TaskSettingsView
             DeserializeActiveGroups()
             SetCategoryColor(obj.SelectedCategory.Name)
         End If
+        obj.Dispose()
     End Sub
     ''' <summary>
     ''' Index -1 is the empty edit area and draws nothing. Each item is a colour swatch 15 pixels

@@ -20,10 +20,9 @@ Public Class TaskSettingsView
     Private _isPartialLoad As Boolean = False
     Private _isNew As Boolean = False
     ''' <summary>
-    ''' Field initializers run before InitializeComponent, so this starts as Nothing. The check at
-    ''' 1329 covers the first call.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent.
     ''' </summary>
-    Dim currentGroup As GroupBox = grpScheduleDaily
+    Dim currentGroup As GroupBox
     Dim _userName As String
 
 #Region "Constructor"
@@ -32,6 +31,7 @@ Public Class TaskSettingsView
         MyBase.New(viewName)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
         InitializeStartTimePicker()
     End Sub
 
@@ -39,6 +39,7 @@ Public Class TaskSettingsView
     Friend Sub New(ByVal settings As TaskSettings)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
         ' InitializeStartTimePicker must follow InitializeComponent, because dtpStartTime is
         ' created there.
         InitializeStartTimePicker()
@@ -197,16 +198,17 @@ Public Class TaskSettingsView
                 MessageBox.Show(ADGlobal.abt, dialogTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             ElseIf txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
-                Dim loginDialog As New Pelvera.Dockit.UIManagement.Dialogs.SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                If loginDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
-                    IsDirty = True
-                    ' Update is this class's own method and shadows Control.Update by name, so
-                    ' this call copies the page into _taskSettings rather than repainting.
-                    Update()
-                    Return True
-                Else
-                    Return False
-                End If
+                Using loginDialog As New Pelvera.Dockit.UIManagement.Dialogs.SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                    If loginDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
+                        IsDirty = True
+                        ' Update is this class's own method and shadows Control.Update by name, so
+                        ' this call copies the page into _taskSettings rather than repainting.
+                        Update()
+                        Return True
+                    Else
+                        Return False
+                    End If
+                End Using
             End If
         End If
         Update()
@@ -329,6 +331,7 @@ Public Class TaskSettingsView
             ' HasPasswordChanged is set only when the dialog returns OK.
             _taskSettings.ScheduleSettings.HasPasswordChanged = True
         End If
+        loginDialog.Dispose()
     End Sub
 
     Private Sub cmdSelectMonths_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectMonths.Click
@@ -342,6 +345,7 @@ Public Class TaskSettingsView
             DisplayScheduleDescription()
         End If
 
+        monthSelectionDialog.Dispose()
         monthSelectionDialog = Nothing
     End Sub
 
@@ -987,6 +991,7 @@ Public Class TaskSettingsView
             DeserializeActiveGroups()
             SetCategoryColor(category.SelectedCategory.Name)
         End If
+        category.Dispose()
     End Sub
 
     ''' <summary>

@@ -22,16 +22,17 @@ Public Class TaskSettingsView
     Private _originalTaskName As String = ""
     Private _isPartialLoad As Boolean = False
     ''' <summary>
-    ''' Field initializers run before InitializeComponent, so this starts as Nothing.
+    ''' Set to grpScheduleDaily in the constructors, after InitializeComponent.
     ''' InvalidateScheduleSettings checks for Nothing before hiding it.
     ''' </summary>
-    Private currentGroup As GroupBox = grpScheduleDaily
+    Private currentGroup As GroupBox
     Private _userName As String
 
     Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
         MyBase.New(viewName)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
 
         ' Must follow InitializeComponent, because the picker exists only from there and this
         ' replaces the designer's custom format.
@@ -42,6 +43,7 @@ Public Class TaskSettingsView
     Friend Sub New(ByVal settings As TaskSettings)
         _taskSettings = settings
         InitializeComponent()
+        currentGroup = grpScheduleDaily
 
         InitializeStartTimePicker()
     End Sub
@@ -304,15 +306,16 @@ Public Class TaskSettingsView
             ' OK saves and accepts the page; Cancel rejects it without saving.
             If txtRunAs.Text.Trim() <> _userName Or _taskSettings.ScheduleSettings.UserName <> _userName Or String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
                 'EDT#1624 - Scheduler not working 
-                Dim objSchedulePasswordDialog As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                If objSchedulePasswordDialog.ShowDialog(FindForm()) = DialogResult.OK Then
-                    IsDirty = True
-                    Update()
-                    Return True
-                Else
+                Using objSchedulePasswordDialog As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                    If objSchedulePasswordDialog.ShowDialog(FindForm()) = DialogResult.OK Then
+                        IsDirty = True
+                        Update()
+                        Return True
+                    Else
 
-                    Return False
-                End If
+                        Return False
+                    End If
+                End Using
 
             End If
         End If
@@ -549,6 +552,7 @@ Public Class TaskSettingsView
             ' Marked dirty so that Update writes the schedule settings again.
             IsDirty = True
         End If
+        objSchedulePasswordDialog.Dispose()
     End Sub
     'Bug fix#1039
 
@@ -562,6 +566,7 @@ Public Class TaskSettingsView
             ' The description reads the month list from the trigger, so it is refreshed after OK.
             DisplayScheduleDescription()
         End If
+        monthOptionsDialog.Dispose()
         monthOptionsDialog = Nothing
     End Sub
 
@@ -614,6 +619,7 @@ Public Class TaskSettingsView
         Else
             userName = ProfileList.Text
         End If
+        dialog.Dispose()
 
         LoadProfiles(True)
         FindAndSelectProfile(ProfileList, userName)
@@ -645,6 +651,7 @@ Public Class TaskSettingsView
         Else
             userName = InteractiveProfileList.Text
         End If
+        dialog.Dispose()
 
         LoadProfiles(False)
         FindAndSelectProfile(InteractiveProfileList, userName)
@@ -1376,6 +1383,7 @@ Public Class TaskSettingsView
             DeserializeActiveGroups()
             SetCategoryColor(objCategories.SelectedCategory.Name)
         End If
+        objCategories.Dispose()
     End Sub
     'EDT#195
     Private Sub SetCategoryColor(CategoryName As String)
