@@ -20,7 +20,7 @@ Public Class RuleEditorForm
     ''' A metadata-field choice in FieldCombo. ToString gives "FieldName (Category)", which is shown
     ''' in the combo and copied into every rule built from it. For example, "Author (Metadata
     ''' Filters)". Columns from the metadata table have an empty category, so they show as "Name
-    ''' ()".
+    ''' ()". The name checks read FieldName alone (SelectedFieldName).
     ''' </summary>
     Private Class FieldEntry
         Public FieldName As String
@@ -172,6 +172,15 @@ Public Class RuleEditorForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The name of the field chosen in FieldCombo, without its category; empty when none is chosen.
+    ''' </summary>
+    Private Function SelectedFieldName() As String
+        Dim entry As FieldEntry = TryCast(FieldCombo.SelectedItem, FieldEntry)
+        If entry Is Nothing Then Return String.Empty
+        Return entry.FieldName
+    End Function
+
     Private Sub SetOperatorComboData(Optional ByVal import As Boolean = True)
         OperatorCombo.Items.Clear()
         OperatorCombo.Items.Add(FilterConstants.Greater)
@@ -182,9 +191,9 @@ Public Class RuleEditorForm
         OperatorCombo.Items.Add(FilterConstants.NotEqual)
 
         ' Between is inserted before the text operators and only for these two fields. It depends
-        ' on FieldCombo.Text at the moment of the call, so the constructor's call runs before any
-        ' field is selected.
-        If FieldCombo.Text = FileSystemFields.ExpirationDate.ToString Or FieldCombo.Text = FileSystemFields.EffectiveDate.ToString Then
+        ' on the field chosen in FieldCombo at the moment of the call, so the constructor's call
+        ' runs before any field is selected.
+        If SelectedFieldName() = FileSystemFields.ExpirationDate.ToString Or SelectedFieldName() = FileSystemFields.EffectiveDate.ToString Then
             OperatorCombo.Items.Add(FilterConstants.Between)
         End If
 
@@ -406,9 +415,9 @@ Public Class RuleEditorForm
                 Dim dtval As Date = Nothing
                 ' A value from the date picker (a date field) goes into the expression as
                 ' MM/dd/yyyy. The display text keeps what the user typed.
-                ' The "/" in this format is replaced by the culture's date separator.
+                ' The "/" in this format is kept as a slash on every culture.
                 If Not ValueText.Visible AndAlso Date.TryParse(textvalue, dtval) Then
-                    strFilterValue = String.Concat(strText, FilterConstants.Space, selectedLiatItem.ToString, FilterConstants.Space, OperatorCombo.Text, FilterConstants.Space, dtval.ToString("MM/dd/yyyy"), FilterConstants.SingleQoutes)
+                    strFilterValue = String.Concat(strText, FilterConstants.Space, selectedLiatItem.ToString, FilterConstants.Space, OperatorCombo.Text, FilterConstants.Space, dtval.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), FilterConstants.SingleQoutes)
                     strFilterText = String.Concat(strText, FilterConstants.Space, selectedLiatItem.ToString, FilterConstants.Space, OperatorCombo.Text, FilterConstants.Space, textvalue, FilterConstants.SingleQoutes)
 
                 ElseIf selectedLiatItem.FieldName = "Expiration Date" Or _
@@ -444,10 +453,11 @@ Public Class RuleEditorForm
             OrToFilterButton.Enabled = True
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("AssignConditionForm", "Update custom filters", ex.Message)
+            MessageBox.Show("The rule could not be added. Please check the selected column, condition and value.", "Assign Condition", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
-            ' Runs even when building the rule fails, so the bracket and delete buttons are
-            ' enabled once any add is attempted.
-            EnableControls(True)
+            ' Runs even when building the rule fails. The bracket and delete buttons are
+            ' enabled only while the list holds at least one rule.
+            EnableControls(RulesList.Items.Count > 0)
         End Try
 
     End Sub
@@ -592,7 +602,7 @@ Public Class RuleEditorForm
     Private Sub FieldCombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles FieldCombo.SelectionChangeCommitted
         ' Field names are compared in lower case against the enum names. Date fields get the date
         ' picker and fewer operators.
-        Select Case FieldCombo.Text.ToLower
+        Select Case SelectedFieldName().ToLower
             Case FileSystemFields.LastModified.ToString.ToLower, FileSystemFields.DateCreated.ToString.ToLower, FileSystemFields.ExpirationDate.ToString.ToLower, FileSystemFields.EffectiveDate.ToString.ToLower
                 SetOperatorComboData(False)
                 ValueText.Visible = False
@@ -643,7 +653,7 @@ Public Class RuleEditorForm
             ValueCombo.Items.Add(UserInterfaceConstants.ThisMonth.ToString)
             ValueCombo.Items.Add(UserInterfaceConstants.NextMonth.ToString)
         Else
-            Select Case FieldCombo.Text.ToLower
+            Select Case SelectedFieldName().ToLower
                 Case FileSystemFields.LastModified.ToString.ToLower, FileSystemFields.DateCreated.ToString.ToLower, FileSystemFields.ExpirationDate.ToString.ToLower, FileSystemFields.EffectiveDate.ToString.ToLower
                     ValueText.Visible = False
                     ValueCombo.Visible = False
