@@ -154,7 +154,11 @@ Partial Public Class SourceBrowserForm
 
                 Try
                     If (IO.File.Exists(source)) Then
-                        NTFSPermission(source, flag)
+                        If flagsharepermission Then
+                            NTFSPermission(source, flag)
+                        Else
+                            NTFSPermission(source)
+                        End If
                     Else
                         If (IO.Directory.Exists(source)) Then
                             'Process the folders
@@ -239,6 +243,7 @@ Partial Public Class SourceBrowserForm
             'Recursively process each folder
         Catch exp As Exception
             ' If reading or listing this folder fails, nothing below it is visited.
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.dew(), UiText.dgs(), exp.Message)
             iValue = 0
             total = 0
             servers = Nothing
@@ -343,15 +348,7 @@ Partial Public Class SourceBrowserForm
 
                     Dim user As String = Me.builder.GetPermissionUserName(sc, CType(Rule.IdentityReference, SecurityIdentifier))
 
-                    If Not permissionListView.Items.ContainsKey(user) Then
-
-                        Dim listItem As ListViewItem = permissionListView.Items.Add(user, user, 0)
-                        ' Items.Add has already put the item in the list view; this call also
-                        ' places it in the first group, on the list view's thread. The caller's
-                        ' list view must have at least one group.
-                        permissionListView.Invoke(New AddItemDelegate(AddressOf permissionListView.Groups(0).Items.Add), New Object() {listItem})
-
-                    End If
+                    AddPermissionItem(user, 0)
                 Next
                 ' The share ACL text lands in sb, and users are added only when the read reports
                 ' success. _networkcreds is Nothing unless another context was chosen.
@@ -362,11 +359,7 @@ Partial Public Class SourceBrowserForm
 
                     For Each KA As String In builder.GetListofUniquePermissionUsers(sc, sb, _networkcreds, owner1).Keys
 
-                        If Not permissionListView.Items.ContainsKey(KA) Then
-
-                            Dim listItem As ListViewItem = permissionListView.Items.Add(KA, KA, 2)
-                            permissionListView.Invoke(New AddItemDelegate(AddressOf permissionListView.Groups(0).Items.Add), New Object() {listItem})
-                        End If
+                        AddPermissionItem(KA, 2)
                     Next
                     Return
                 End If
@@ -377,11 +370,7 @@ Partial Public Class SourceBrowserForm
 
                         Dim user As String = Me.builder.GetPermissionUserName(sc, CType(Rule.IdentityReference, SecurityIdentifier))
 
-                        If Not permissionListView.Items.ContainsKey(user) Then
-
-                            Dim listItem As ListViewItem = permissionListView.Items.Add(user, user, 2)
-                            permissionListView.Invoke(New AddItemDelegate(AddressOf permissionListView.Groups(0).Items.Add), New Object() {listItem})
-                        End If
+                        AddPermissionItem(user, 2)
 
                     Next
                     Return
@@ -394,11 +383,7 @@ Partial Public Class SourceBrowserForm
 
                     For Each KA As String In builder.GetListofUniquePermissionUsers(sc, sb, _networkcreds, owner1).Keys
 
-                        If Not permissionListView.Items.ContainsKey(KA) Then
-
-                            Dim listItem As ListViewItem = permissionListView.Items.Add(KA, KA, 2)
-                            permissionListView.Invoke(New AddItemDelegate(AddressOf permissionListView.Groups(0).Items.Add), New Object() {listItem})
-                        End If
+                        AddPermissionItem(KA, 2)
                     Next
 
                 End If
@@ -424,7 +409,6 @@ Partial Public Class SourceBrowserForm
     ''' </summary>
     Private Sub NTFSPermission(ByVal filePath As String)
         Dim rights As FileSystemRights
-        Dim listItem As ListViewItem
 
         For Each Rule As FileSystemAccessRule In builder.GetFileAdviceandOwner(filePath)
 
@@ -444,15 +428,26 @@ Partial Public Class SourceBrowserForm
                     rights = FileSystemRights.FullControl
                 End If
 
-                If Not permissionListView.Items.ContainsKey(rights.ToString()) Then
-
-                    listItem = permissionListView.Items.Add(rights.ToString(), rights.ToString(), 0)
-                    permissionListView.Invoke(New AddItemDelegate(AddressOf permissionListView.Groups(0).Items.Add), New Object() {listItem})
-                End If
+                AddPermissionItem(rights.ToString(), 0)
 
             End If
         Next
 
+    End Sub
+
+    ''' <summary>
+    ''' Adds the key once to the list view and its first group, on the list view's thread. The
+    ''' caller's list view must have at least one group.
+    ''' </summary>
+    Private Sub AddPermissionItem(ByVal key As String, ByVal imageIndex As Integer)
+        If permissionListView.InvokeRequired Then
+            permissionListView.Invoke(New Action(Of String, Integer)(AddressOf AddPermissionItem), New Object() {key, imageIndex})
+            Return
+        End If
+        If Not permissionListView.Items.ContainsKey(key) Then
+            Dim listItem As ListViewItem = permissionListView.Items.Add(key, key, imageIndex)
+            permissionListView.Groups(0).Items.Add(listItem)
+        End If
     End Sub
 
 #End Region
