@@ -125,7 +125,9 @@ Public Class UserImportForm
                     ImportAccounts(creden, txtDCName.Text)
 
                 Catch ex As Exception
-
+                    Me.Invoke(New ResultDelegate(Of DialogResult)(Function() MessageBox.Show(ex.Message, UiText.eyc(), MessageBoxButtons.OK, MessageBoxIcon.Error)))
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.dwh(), UiText.dwi(), ex.Message)
+                    Me.DialogResult = Windows.Forms.DialogResult.None
                 Finally
                     processStatusUpdater.MarqueeStyle = False
                 End Try
@@ -159,12 +161,18 @@ Public Class UserImportForm
     End Sub
 
     Public Sub ImportAccounts(ByVal cred As System.Net.NetworkCredential, ByVal DName As String)
+        Dim principalContext As PrincipalContext = Nothing
+        Dim directoryContext As Domain = Nothing
+        Dim u As UserPrincipal = Nothing
+        Dim g As GroupPrincipal = Nothing
+        Dim ps As PrincipalSearcher = Nothing
+        Dim psg As PrincipalSearcher = Nothing
+        Dim usearch As PrincipalSearchResult(Of Principal) = Nothing
+        Dim gsearch As PrincipalSearchResult(Of Principal) = Nothing
         Try
 
             Dim objCustomRegex As AppEnvironmentHost.AclHelper = New AppEnvironmentHost.AclHelper()
-            Dim principalContext As PrincipalContext = Nothing
             Dim principalContext1 As DirectoryContext = Nothing
-            Dim directoryContext As Domain = Nothing
             Dim domainName As String = String.Empty
             Dim gDomainName As String = ""
             ' The cancel flag is reset on every run, so a cancel from an earlier lookup does not
@@ -195,19 +203,17 @@ Public Class UserImportForm
 
             End If
 
-            Dim u As UserPrincipal = New UserPrincipal(principalContext)
+            u = New UserPrincipal(principalContext)
 
-            Dim g As GroupPrincipal = New GroupPrincipal(principalContext)
+            g = New GroupPrincipal(principalContext)
 
-            Dim ps As PrincipalSearcher = New PrincipalSearcher(u)
-            Dim psg As PrincipalSearcher = New PrincipalSearcher(g)
+            ps = New PrincipalSearcher(u)
+            psg = New PrincipalSearcher(g)
 
 
             ' perform the search
-            Dim usearch As PrincipalSearchResult(Of Principal)
             usearch = ps.FindAll()
 
-            Dim gsearch As PrincipalSearchResult(Of Principal)
             gsearch = psg.FindAll()
 
             ' iterate over the result
@@ -256,6 +262,15 @@ Public Class UserImportForm
             ' profile and retry.
             Me.DialogResult = Windows.Forms.DialogResult.None
             Exit Sub
+        Finally
+            If gsearch IsNot Nothing Then gsearch.Dispose()
+            If usearch IsNot Nothing Then usearch.Dispose()
+            If psg IsNot Nothing Then psg.Dispose()
+            If ps IsNot Nothing Then ps.Dispose()
+            If g IsNot Nothing Then g.Dispose()
+            If u IsNot Nothing Then u.Dispose()
+            If principalContext IsNot Nothing Then principalContext.Dispose()
+            If directoryContext IsNot Nothing Then directoryContext.Dispose()
         End Try
 
     End Sub
@@ -271,34 +286,40 @@ Public Class UserImportForm
         Dim tempgroupname As String = String.Empty
         Dim groupname As String = ""
         Dim domainGroupdeatils As SearchResult
-        Dim DeSearchGroup As DirectorySearcher
+        Dim DeSearchGroup As DirectorySearcher = Nothing
         Dim deGroup As DirectoryEntry = Nothing
         Dim deSearchRoot As DirectoryEntry = Nothing
         Dim Dive_LDAPPath As String = UiText.dvz()
+        Try
 
-        If String.IsNullOrEmpty(usn) AndAlso String.IsNullOrEmpty(pwd) Then
-            deSearchRoot = New DirectoryEntry(String.Format(UiText.dwa(), DName))
-            ' This throws if the property has no values; the exception reaches the catch in
-            ' ImportAccounts, which shows and logs it.
-            Dive_LDAPPath = Dive_LDAPPath & deSearchRoot.Properties(UiText.dwb())(0).ToString()
-            deGroup = New DirectoryEntry(String.Format(UiText.dwc(), DName, Dive_LDAPPath))
+            If String.IsNullOrEmpty(usn) AndAlso String.IsNullOrEmpty(pwd) Then
+                deSearchRoot = New DirectoryEntry(String.Format(UiText.dwa(), DName))
+                ' This throws if the property has no values; the exception reaches the catch in
+                ' ImportAccounts, which shows and logs it.
+                Dive_LDAPPath = Dive_LDAPPath & deSearchRoot.Properties(UiText.dwb())(0).ToString()
+                deGroup = New DirectoryEntry(String.Format(UiText.dwc(), DName, Dive_LDAPPath))
 
-        Else
-            deSearchRoot = New DirectoryEntry(String.Format(UiText.dwa(), DName), usn, pwd, AuthenticationTypes.Secure)
-            Dive_LDAPPath = Dive_LDAPPath & deSearchRoot.Properties(UiText.dwb())(0).ToString()
-            deGroup = New DirectoryEntry(String.Format(UiText.dwc(), DName, Dive_LDAPPath), usn, pwd, AuthenticationTypes.Secure)
-        End If
+            Else
+                deSearchRoot = New DirectoryEntry(String.Format(UiText.dwa(), DName), usn, pwd, AuthenticationTypes.Secure)
+                Dive_LDAPPath = Dive_LDAPPath & deSearchRoot.Properties(UiText.dwb())(0).ToString()
+                deGroup = New DirectoryEntry(String.Format(UiText.dwc(), DName, Dive_LDAPPath), usn, pwd, AuthenticationTypes.Secure)
+            End If
 
-        DeSearchGroup = New DirectorySearcher(deGroup)
-        DeSearchGroup.SearchScope = SearchScope.Subtree
-        DeSearchGroup.PropertiesToLoad.Add(UiText.dwd())
-        DeSearchGroup.Filter = String.Format(UiText.dwe(), Domain)
+            DeSearchGroup = New DirectorySearcher(deGroup)
+            DeSearchGroup.SearchScope = SearchScope.Subtree
+            DeSearchGroup.PropertiesToLoad.Add(UiText.dwd())
+            DeSearchGroup.Filter = String.Format(UiText.dwe(), Domain)
 
-        domainGroupdeatils = DeSearchGroup.FindOne
-        If (domainGroupdeatils IsNot Nothing) Then
-            tempgroupname = domainGroupdeatils.Properties(UiText.dwd())(0).ToString()
-        End If
-        Return tempgroupname
+            domainGroupdeatils = DeSearchGroup.FindOne
+            If (domainGroupdeatils IsNot Nothing) Then
+                tempgroupname = domainGroupdeatils.Properties(UiText.dwd())(0).ToString()
+            End If
+            Return tempgroupname
+        Finally
+            If DeSearchGroup IsNot Nothing Then DeSearchGroup.Dispose()
+            If deGroup IsNot Nothing Then deGroup.Dispose()
+            If deSearchRoot IsNot Nothing Then deSearchRoot.Dispose()
+        End Try
 
     End Function
 End Class
