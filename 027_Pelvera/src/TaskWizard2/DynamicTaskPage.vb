@@ -79,7 +79,7 @@ Public Class DynamicTaskPage
         End Get
         Set(ByVal value As ImportModel.ContentSource)
             _taskSettings = value
-            Me._taskPage.TaskType = DirectCast(_taskSettings, AppEnvironmentHost.ConfigurationSource).GetTaskType()
+            If Me._taskPage IsNot Nothing Then Me._taskPage.TaskType = DirectCast(_taskSettings, AppEnvironmentHost.ConfigurationSource).GetTaskType()
         End Set
     End Property
 End Class
