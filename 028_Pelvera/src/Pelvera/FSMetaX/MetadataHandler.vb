@@ -206,11 +206,11 @@ Err_handler:
 
         Err.Clear()
         If Err.Number = 0 Then
+            Err.Clear()
             Dim fileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read)
 
             'Catching  UnAuthorized Access Error.
 
-            Err.Clear()
             If Err.Number = 0 Then
                 'Checking the Permission to Read the file.
                 If fileStream.CanRead = True Then
@@ -223,8 +223,12 @@ Err_handler:
                         If Not objFile.SpecialProperties Is Nothing Then
                             objEnumSpecialProp = objFile.SpecialProperties
                         End If
+                        Err.Clear()
                         objEnumSummaryProp = objFile.SummaryProperties.SummaryEnum
                         objEnumAdvancedSummary = objFile.AdvancedSummaryProperties.AdvancedEnum
+                        If Err.Number <> 0 Then
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.ReadPropertiesError(), Err.Number, Err.Description)
+                        End If
                         Err.Clear()
                         If Err.Number = 0 Then
                             objEnumSpecialProp.Add(StringTable.TitleKey(), objFile.SummaryProperties.Title)
@@ -256,11 +260,11 @@ Err_handler:
                                     For j As Integer = 0 To _specificProperties.Length - 1
                                         z = _specificProperties(j).IndexOf(StringTable.PropertySeparator())
                                         If objEnumSpecialProp.ContainsKey(_specificProperties(j).Remove(0, z + 1).TrimStart(New Char() {})) Then
-                                            strString = strString + StringTable.FieldSeparator() + DoubleQoutes(objEnumSpecialProp.Item(_specificProperties(j).Remove(0, z + 1)))
+                                            strString = strString + StringTable.FieldSeparator() + DoubleQoutes(objEnumSpecialProp.Item(_specificProperties(j).Remove(0, z + 1).TrimStart(New Char() {})))
                                         ElseIf objEnumAdvancedSummary.ContainsKey(_specificProperties(j).Remove(0, z + 1).TrimStart(New Char() {})) Then
-                                            strString = strString + StringTable.FieldSeparator() + DoubleQoutes(objEnumAdvancedSummary.Item(_specificProperties(j).Remove(0, z + 1)))
+                                            strString = strString + StringTable.FieldSeparator() + DoubleQoutes(objEnumAdvancedSummary.Item(_specificProperties(j).Remove(0, z + 1).TrimStart(New Char() {})))
                                         ElseIf objEnumSummaryProp.ContainsKey(_specificProperties(j).Remove(0, z + 1).TrimStart(New Char() {})) Then
-                                            strString = strString + StringTable.FieldSeparator() + DoubleQoutes(objEnumSummaryProp.Item(_specificProperties(j).Remove(0, z + 1)))
+                                            strString = strString + StringTable.FieldSeparator() + DoubleQoutes(objEnumSummaryProp.Item(_specificProperties(j).Remove(0, z + 1).TrimStart(New Char() {})))
                                         ElseIf objFile.CustomProperties.GetItem.ContainsKey(_specificProperties(j).ToLower) Then
                                             strString = strString + StringTable.FieldSeparator() + DoubleQoutes(objFile.CustomProperties.GetItem(_specificProperties(j).ToLower))
                                         Else
@@ -289,7 +293,7 @@ Err_handler:
                                         stringValue = ""
 
                                         If objEnumSpecialProp.ContainsKey(_specificProperties(j).Remove(0, z + 1)) Then
-                                            stringValue = FormatQuotes(objEnumSpecialProp.Item(_specificProperties(j)))
+                                            stringValue = FormatQuotes(objEnumSpecialProp.Item(_specificProperties(j).Remove(0, z + 1)))
                                         ElseIf objEnumAdvancedSummary.ContainsKey(_specificProperties(j)) Then
                                             stringValue = FormatQuotes(objEnumAdvancedSummary.Item(_specificProperties(j)))
                                         ElseIf objEnumSummaryProp.ContainsKey(_specificProperties(j)) Then
@@ -301,8 +305,8 @@ Err_handler:
                                         stringValue = stringValue.Trim.TrimStart("'"c)
                                         stringValue = stringValue.Trim.TrimEnd("'"c)
                                         rs.Item(j + 1) = stringValue.Trim.TrimStart(Chr(34))
-                                        PropertyTable.Rows.Add(rs)
                                     Next j
+                                    PropertyTable.Rows.Add(rs)
                                 End If
                                 Dim qSheetName As String = metadataFileName.Substring(metadataFileName.LastIndexOf(StringTable.PathSeparator()) + 1)
                                 qSheetName = qSheetName.Substring(0, qSheetName.IndexOf(StringTable.ResourceText21()))
