@@ -99,7 +99,7 @@ Namespace Pelvera.FSMetaX
                         settingsStream = New FileStream(settingsFilePath, FileMode.Open, FileAccess.Read, FileShare.Read)
                         formatter = New SoapFormatter()
                         settings = CType(formatter.Deserialize(settingsStream), Hashtable)
-                        If Not settings Is Nothing And settings.ContainsKey(StringTable.ResourceText09()) Then
+                        If Not settings Is Nothing AndAlso settings.ContainsKey(StringTable.ResourceText09()) Then
                             Dim keyTables() As System.Collections.IDictionary = CType(settings(StringTable.ResourceText09()), System.Collections.IDictionary())
                             If Not keyTables Is Nothing Then
                                 Dim keyTable As System.Collections.IDictionary
