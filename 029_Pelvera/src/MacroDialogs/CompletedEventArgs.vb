@@ -20,7 +20,10 @@ Public Class CompletedEventArgs
         End Get
     End Property
 
-    Public WriteOnly Property Successful() As Boolean
+    Public Property Successful() As Boolean
+        Get
+            Return Me._successful
+        End Get
         Set(ByVal bSuccess As Boolean)
             _successful = bSuccess
         End Set
