@@ -222,10 +222,17 @@ Public Class ProgressDialog
 
 #Region " Text Report Code "
     ''' <summary>
-    ''' The controls are written here without Invoke. A ProgressValue outside the bar's range (0 to
+    ''' A call from another thread re-enters itself through Invoke, so the controls are written on
+    ''' the UI thread (a dialog of an earlier run, disposed but still listening, has no handle).
+    ''' A ProgressValue outside the bar's range (0 to
     ''' 100 by default) makes the Value setter throw ArgumentOutOfRangeException.
     ''' </summary>
     Private Sub processingUpdate(ByVal sender As Object, ByVal e As StatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
+
+        If (Me.InvokeRequired AndAlso Me.IsHandleCreated) Then
+            Me.Invoke(New Action(Of Object, StatusUpdateEventArgs)(AddressOf processingUpdate), sender, e)
+            Return
+        End If
 
         If m_strLabelStatusBuffer <> e.StatusText Then
             StatusLabel.Text = e.StatusText
