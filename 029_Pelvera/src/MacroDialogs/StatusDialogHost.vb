@@ -44,11 +44,13 @@ Public Class StatusDialogHost
             ' Blocks until the task ends. The dialog is then disposed and cleared, so FinishStatus
             ' and the setters below do nothing outside a run.
             statusDialog.ShowStatus(parentControl, strText, data)
+        Catch ex As Exception
+            Throw
+        Finally
             If (statusDialog IsNot Nothing) Then
                 statusDialog.Dispose()
                 statusDialog = Nothing
             End If
-        Catch ex As Exception
         End Try
     End Sub
 
