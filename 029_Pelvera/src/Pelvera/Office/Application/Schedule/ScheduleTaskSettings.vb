@@ -403,6 +403,7 @@ Namespace Pelvera.Office.Application.Schedule
                     Catch ex As Exception
                         'failed to remove the task
                         LogManager.ActiveLogger.WriteToLog(LocalizedText.jz(), LocalizedText.ka(), ex.Message, LocalizedText.kb() & ScheduleTaskName)
+                        Throw
                     End Try
                     Exit Sub
                 End If
