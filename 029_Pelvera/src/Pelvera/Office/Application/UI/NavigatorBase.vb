@@ -57,6 +57,8 @@ Partial Public MustInherit Class NavigatorBase
     ''' <remarks></remarks>
     Private Sub ActivateView(ByVal viewName As String) Implements INavigator.ActivateView
 
+        Dim previousView As FormView = Nothing
+        Dim deactivated As Boolean = False
         Try
 
             ' Blocks redraw of the whole form while the page is swapped, and Finally always
@@ -72,7 +74,9 @@ Partial Public MustInherit Class NavigatorBase
             If viewName <> String.Empty And ViewNames.Contains(viewName) Then
 
                 'deactivate current view
+                previousView = Me.mActiveView
                 Me.DeactivateCurrentView()
+                deactivated = True
 
                 Dim view As FormView
 
@@ -106,6 +110,13 @@ Partial Public MustInherit Class NavigatorBase
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("NavigatorBase", "ActivateView", viewName, ex.Message)
+            If deactivated AndAlso Me.mActiveView Is previousView Then
+                If previousView IsNot Nothing Then
+                    Me.AttachView(previousView)
+                    previousView.Activate()
+                End If
+                Throw
+            End If
 
         Finally
             UIManagement.LockWindowUpdate(0)
