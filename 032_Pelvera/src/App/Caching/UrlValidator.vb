@@ -184,6 +184,8 @@ Namespace App.Caching
 
         Private Declare Auto Function DeleteUrlCacheEntryA Lib "wininet.dll" Alias "DeleteUrlCacheEntryA" (ByVal lpszUrlName As IntPtr) As Boolean
 
+        Private Declare Function FindCloseUrlCache Lib "wininet.dll" Alias "FindCloseUrlCache" (ByVal hEnumHandle As IntPtr) As Boolean
+
         Public Shared Function ListCachedUrls(
             statusUpdater As ProcessStatusUpdater) As List(Of String)
 
@@ -210,14 +212,19 @@ Namespace App.Caching
 
             If Not findHandle.Equals(IntPtr.Zero) And _
                ErrorNoMoreItems.Equals(Marshal.GetLastWin32Error()) Then
+                FindCloseUrlCache(findHandle)
                 Return urls
+            End If
+
+            If Not findHandle.Equals(IntPtr.Zero) Then
+                FindCloseUrlCache(findHandle)
             End If
 
             ' Size probe. With no buffer and a size of 0, the required byte count is written into
             ' requiredSize.
             findHandle = FindFirstUrlCacheEntryA(Nothing, IntPtr.Zero, requiredSize)
 
-            If Not findHandle.Equals(IntPtr.Zero) And _
+            If findHandle.Equals(IntPtr.Zero) And _
                ErrorNoMoreItems.Equals(Marshal.GetLastWin32Error()) Then
                 Return urls
             End If
@@ -272,6 +279,10 @@ Namespace App.Caching
                 End If
             End While
 
+            If Not findHandle.Equals(IntPtr.Zero) Then
+                FindCloseUrlCache(findHandle)
+            End If
+
             Marshal.FreeHGlobal(buffer)
 
             Return urls
@@ -286,7 +297,9 @@ Namespace App.Caching
             Dim result As SystemTime
             result = New SystemTime()
 
-            FileTimeToLocalFileTime(value, value)
+            Dim localTime As FileTime
+            FileTimeToLocalFileTime(value, localTime)
+            value = localTime
             FileTimeToSystemTime(value, result)
 
             If result.Year <> 0 Then
