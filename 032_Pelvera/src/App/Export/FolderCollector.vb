@@ -10,7 +10,8 @@ Namespace App.Export
     ''' <summary>
     ''' Opens a list or folder by address and queues two remote requests per folder, one for files
     ''' and one for subfolders. The nested collectors handle the results and raise ItemCollected
-    ''' with an address and the requested column values, in the order of requestSettings.Files.
+    ''' with an address and the requested column values, in the order of requestSettings.Files
+    ''' for files and requestSettings.Folders for folders.
     ''' </summary>
     Friend Class FolderCollector
 
@@ -85,9 +86,8 @@ Namespace App.Export
                 Dim columnValues As New ArrayList
                 If Not (currentFolder Is Nothing) And requestSettings.Files.Count <> 0 Then
                     currentViewValue = currentList.ezt
-                    ' From here on both collectors build their query and read row values from the
-                    ' names in Folders, because they loop over Files.
-                    requestSettings.Files = requestSettings.Folders
+                    ' The file collector builds its query and reads row values from the names in
+                    ' Files, and the folder collector from the names in Folders.
                     ' BusyChanged is called without a null check, so it must be assigned before
                     ' TryOpenList runs with a non-empty Files.
                     BusyChanged.Invoke(True)
@@ -120,10 +120,9 @@ Namespace App.Export
                 MessageBox.Show(ex.Message, AppLogger.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 AppLogger.GetErrorLogWriter().WriteToLog(i.ResourceText.dvl(), i.ResourceText.dvm(), ex.Message)
             Finally
-                ' This runs on success too, so the context lasts only for this call. The
-                ' collectors queued by CollectContent copy it in their constructors, which run
-                ' before this point.
-                If Me.siteContext IsNot Nothing Then
+                ' The context is kept while a walk runs, since the folder collectors queued by
+                ' CollectContent copy it in their constructors, including those queued later.
+                If Me.siteContext IsNot Nothing AndAlso Not (opened AndAlso requestSettings.Files.Count <> 0) Then
                     siteContext.Dispose()
                     siteContext.wxWqTZ()
                     siteContext = Nothing
@@ -267,9 +266,9 @@ Namespace App.Export
                 Else
                     queryValue.TT5nA = i.ResourceText.dvh()
                 End If
-                For Each fieldName As String In ownerCollector.requestSettings.Files
-                    ' One entry is added per requested column, in the same order as Files. An
-                    ' empty Files list leaves the field list empty.
+                For Each fieldName As String In ownerCollector.requestSettings.Folders
+                    ' One entry is added per requested column, in the same order as Folders. An
+                    ' empty Folders list leaves the field list empty.
                     fieldBuilder.Append(i.ResourceText.cuk() & fieldName & i.ResourceText.dvd())
                 Next
                 queryValue.ViewFields = fieldBuilder.ToString
@@ -293,7 +292,7 @@ Namespace App.Export
                         ' nor walked into.
                         If data.etn Then
                             If ownerCollector.requestSettings.Traversal <> TraversalOptions.AllItems Then
-                                For Each fieldName As String In ownerCollector.requestSettings.Files
+                                For Each fieldName As String In ownerCollector.requestSettings.Folders
                                     ' Only the first row is read. A column name that is missing
                                     ' from the row throws, and the catch then skips both the
                                     ' report and the descent for this folder.
@@ -456,7 +455,7 @@ Namespace App.Export
                             ownerCollector.ItemCollected.Invoke(fileItem.mmwsJZ.ezl, columnValues)
                         End If
                     Else
-                        ownerCollector.siteContext.oaEI1.ZYKeJ(RequestType.CollectFilesOnly)
+                        ownerCollector.manager.ZYKeJ(RequestType.CollectFilesOnly)
                     End If
                 Catch ex As Exception
                     AppLogger.GetErrorLogWriter().WriteToLog(i.ResourceText.cac(), i.ResourceText.dvb(), ex.Message)
