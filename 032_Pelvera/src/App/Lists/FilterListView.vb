@@ -122,19 +122,19 @@ Public Class FilterListView
                                 matched = True
                             End If
                         Case 1
-                            If CallByName(values(1), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) > 0 Then
+                            If CallByName(values(1), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) >= 0 Then
                                 matched = True
                             End If
                         Case 2
-                            If CallByName(values(2), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) > 0 Then
+                            If CallByName(values(2), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) >= 0 Then
                                 matched = True
                             End If
                         Case 3
-                            If CallByName(values(3), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) > 0 Then
+                            If CallByName(values(3), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) >= 0 Then
                                 matched = True
                             End If
                         Case 4
-                            If CallByName(values(4), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) > 0 Then
+                            If CallByName(values(4), ResourceStrings.ftb(), CallType.Get, _filterText.Trim("*"c), StringComparison.InvariantCultureIgnoreCase) >= 0 Then
                                 matched = True
                             End If
                     End Select
@@ -214,19 +214,19 @@ Public Class FilterListView
                                 matched = True
                             End If
                         Case 1
-                            If CallByName(values(1), ResourceStrings.ftd(), CallType.Get, _filterText, StringComparison.InvariantCultureIgnoreCase) Then
+                            If String.Equals(CStr(values(1)), _filterText, StringComparison.InvariantCultureIgnoreCase) Then
                                 matched = True
                             End If
                         Case 2
-                            If CallByName(values(2), ResourceStrings.ftd(), CallType.Get, _filterText, StringComparison.InvariantCultureIgnoreCase) Then
+                            If String.Equals(CStr(values(2)), _filterText, StringComparison.InvariantCultureIgnoreCase) Then
                                 matched = True
                             End If
                         Case 3
-                            If CallByName(values(3), ResourceStrings.ftd(), CallType.Get, _filterText, StringComparison.InvariantCultureIgnoreCase) Then
+                            If String.Equals(CStr(values(3)), _filterText, StringComparison.InvariantCultureIgnoreCase) Then
                                 matched = True
                             End If
                         Case 4
-                            If CallByName(values(4), ResourceStrings.ftd(), CallType.Get, _filterText, StringComparison.InvariantCultureIgnoreCase) Then
+                            If String.Equals(CStr(values(4)), _filterText, StringComparison.InvariantCultureIgnoreCase) Then
                                 matched = True
                             End If
 
