@@ -24,7 +24,7 @@ Public Class ManagedPropertiesForm
             ' Names are checked against the existing fields only for versions up to
             ' SharePoint2010. Later versions never refuse a name here.
             If versionFamily <= SPVersionFamily.SharePoint2010 Then
-                If existingFields.Count > 1 Then
+                If existingFields.Count > 0 Then
                     For Each field As String In existingFields
                         If String.Compare(field, FieldNameTextBox.Text.Trim(), StringComparison.InvariantCultureIgnoreCase) = 0 Then
                             Return True
@@ -32,7 +32,7 @@ Public Class ManagedPropertiesForm
                     Next
                     Return False
                 End If
-                Return True
+                Return False
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.geq(), SharePointDefinition.ResourceStrings.gew(), ex.Message)
@@ -55,7 +55,7 @@ Public Class ManagedPropertiesForm
     End Function
     Public Sub UpdateExistingRow(ByVal gridView As DataGridView)
         For indexCount As Integer = 0 To gridView.Rows.Count - 1
-            If gridView.Item(0, indexCount).Value.Equals(FieldNameTextBox.Text) Then
+            If gridView.Item(0, indexCount).Value.Equals(FieldNameTextBox.Text.Trim()) Then
                 gridView.Item(1, indexCount).Value = FieldTypeComboBox.Text
                 Exit For
             End If
