@@ -119,6 +119,7 @@ Partial Public Class Query_LMOff365
         Dim sOperator As String = String.Empty
 
         ' Both combo boxes need a selection before this runs.
+        If cboField.SelectedItem Is Nothing OrElse cboOperator.SelectedItem Is Nothing Then Return Nothing
         Dim fldCaption As OperatorLabel = cboField.SelectedItem
         Dim opCaption As OperatorLabel = cboOperator.SelectedItem
 
@@ -137,6 +138,9 @@ Partial Public Class Query_LMOff365
                 ' Year, month and day are joined without zero padding, so month 3 appears as "3",
                 ' not "03". The caption uses sValue, the date converted to text by VB, instead.
                 sOperator = dt.Year & ResourceStrings.fgd() & dt.Month & ResourceStrings.fgd() & dt.Day
+            ElseIf fldCaption.OpType = ResourceStrings.jwi() Then
+                sValue = cmbBoolean.Text
+                sOperator = sValue
             Else
                 sValue = txtValue.Text
                 sOperator = sValue
@@ -157,7 +161,7 @@ Partial Public Class Query_LMOff365
         sCAMLExpression = ResourceStrings.frk() & StringFormat.Quotes(sColName) & ResourceStrings.frl()
 
         If opCaption.OpType = ResourceStrings.frd() Then
-            sCAMLExpression &= ResourceStrings.frm() & sOperator & ResourceStrings.frn()
+            sCAMLExpression &= ResourceStrings.frm() & System.Security.SecurityElement.Escape(sOperator) & ResourceStrings.frn()
         End If
 
         ' The operator item's Label names the element that wraps the field reference and value.
@@ -211,7 +215,7 @@ Partial Public Class Query_LMOff365
                     newGroup.Nodes.Insert(1, firstNode)
                     frmExp.Nodes.Insert(0, newGroup)
 
-                ElseIf firstNode.Text = ResourceStrings.frh() & andorNode & ResourceStrings.fiy() Then
+                ElseIf firstNode.Text = andorNode Then
                     firstNode.Nodes.Insert(0, frmExpParam)
 
                 Else
