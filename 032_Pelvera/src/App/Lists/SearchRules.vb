@@ -134,6 +134,8 @@ Public Class SearchOptionsForm
 
     Private Sub GetSearchRulesFromForm()
 
+        If rule Is Nothing Then Return
+
         ' IIf returns Object, so the result goes through CInt and then back to the enum type.
         rule.searchScopeLevel = CType(CInt(IIf(Me.AllContentIndexOption.Checked, ScopeLevel.AllContentInIndex, ScopeLevel.CurrentSiteAndSubSite)), ScopeLevel)
         rule.SearchEnumeration = CType(CInt(IIf(Me.AllResultsRadioButton.Checked, SearchEnumerationLevel.All, SearchEnumerationLevel.ItemsOnly)), SearchEnumerationLevel)
