@@ -27,7 +27,7 @@ Public Class ViewMenuItem
 
     Public ReadOnly Property IsSelected() As Boolean
         Get
-            Return _view.IsReadOnly
+            Return Me.Checked
         End Get
     End Property
 End Class
