@@ -20,7 +20,7 @@ Namespace App.Search
             End Get
         End Property
         Friend Function AddResult(ByVal contentType_ As ResultItem) As Integer
-            Me.InnerList.Add(contentType_)
+            Return Me.InnerList.Add(contentType_)
         End Function
 #End Region
     End Class
