@@ -20,7 +20,7 @@ Namespace App.Search
             End Get
         End Property
         Friend Function AddSource(ByVal field_ As ItemSource) As Integer
-            Me.InnerList.Add(field_)
+            Return Me.InnerList.Add(field_)
         End Function
 #End Region
     End Class
