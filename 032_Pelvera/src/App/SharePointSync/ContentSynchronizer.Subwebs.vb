@@ -45,6 +45,7 @@ Partial Public Class ContentSynchronizer
                     ' leaves the method.
                     _contextProvider.ReloadFederatedContext()
                     clientContext.Load(webs)
+                    Web_Collection = clientContext.LoadQuery(webs.Include(Function(tw) tw.Title, Function(tw) tw.ServerRelativeUrl))
                     clientContext.ExecuteQuery()
                 End If
             End Try
@@ -69,7 +70,7 @@ Partial Public Class ContentSynchronizer
                         'web's administration properties
                         Me.CollectWebProperty(operationDialog, String.Format(LogMessages.UrlFormat(), SiteCollectionName.Trim.TrimEnd("/"), subWeb.ServerRelativeUrl), isOnlySiteListener)
                         'Obtaining the subwebs
-                        Me.CrawlSubwebs(operationDialog, String.Format(LogMessages.UrlFormat(), SiteCollectionName.Trim.TrimEnd("/"), subWeb.ServerRelativeUrl), False)
+                        Me.CrawlSubwebs(operationDialog, String.Format(LogMessages.UrlFormat(), SiteCollectionName.Trim.TrimEnd("/"), subWeb.ServerRelativeUrl), False, isOnlySiteListener)
                     Catch ex As Exception
                         ' A failing subsite is logged and its siblings are still visited.
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(LogMessages.LogSource(), LogMessages.ErrorCategory(), LogMessages.WebCollectFailedMessage(), ex.Message)
@@ -107,6 +108,7 @@ Partial Public Class ContentSynchronizer
                     'The error is caused because the token is expired.   
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(LogMessages.LogSource(), LogMessages.ErrorCategory(), LogMessages.TokenExpiredMessage(), Date.Now)
                     _contextProvider.ReloadFederatedContext()
+                    clientContext.Load(webs)
                     If _contextProvider.SharePointVersion > 2 Then
                         Sites = clientContext.LoadQuery(webs.Include(Function(tw) tw.Title, Function(tw) tw.WebTemplate, Function(tw) tw.ServerRelativeUrl, Function(tw) tw.Configuration))
                     Else
@@ -114,6 +116,8 @@ Partial Public Class ContentSynchronizer
                     End If
 
                     clientContext.ExecuteQuery()
+                Else
+                    Throw
                 End If
             End Try
             Try
