@@ -130,7 +130,7 @@ Partial Public Class ContentSynchronizer
 
                     For Each fieldName As String In metadata.Keys
 
-                        ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.FieldValueMessage(), fieldName, metadata.Item(fieldName).ToString())
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.FieldValueMessage(), fieldName, metadata.Item(fieldName))
                         If Not String.IsNullOrEmpty(metadata.Item(fieldName)) Then
                             ' Status and comments are handled outside this loop, so here they are
                             ' only noted.
@@ -308,7 +308,7 @@ Partial Public Class ContentSynchronizer
 
                             ' An empty value clears the field, but only when the field is
                             ' writable, visible, and not a moderation field.
-                            If Not listDefinition.Fields(fieldName).IsReadOnly AndAlso Not listDefinition.Fields(fieldName).IsHidden AndAlso Not [String].Equals(fieldName, Res.ModerationStatusField(), StringComparison.InvariantCultureIgnoreCase) AndAlso Not [String].Equals(fieldName, Res.ModerationCommentsField(), StringComparison.InvariantCultureIgnoreCase) Then
+                            If listDefinition.Fields(fieldName) IsNot Nothing AndAlso Not listDefinition.Fields(fieldName).IsReadOnly AndAlso Not listDefinition.Fields(fieldName).IsHidden AndAlso Not [String].Equals(fieldName, Res.ModerationStatusField(), StringComparison.InvariantCultureIgnoreCase) AndAlso Not [String].Equals(fieldName, Res.ModerationCommentsField(), StringComparison.InvariantCultureIgnoreCase) Then
 
                                 If dateFields.ContainsKey(fieldName) Then
                                     ' A null Nullable(Of DateTime) clears a date field, where an
@@ -460,7 +460,7 @@ Partial Public Class ContentSynchronizer
                         Return True
                     End If
                 Catch restoreEx As Exception
-
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.ErrorDetailFormat(), Res.ServerErrorLabel(), restoreEx.Message)
                 End Try
                 If ex.ServerErrorValue IsNot Nothing Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.ServerLogSource(), Res.UploadServerErrorFormat(), fileName, folderUrl, ex.Message, ex.ServerErrorValue)
@@ -481,19 +481,20 @@ Partial Public Class ContentSynchronizer
                     context.ExecuteQuery()
 
                 Catch restoreEx As Exception
-
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.ErrorDetailFormat(), Res.ServerErrorLabel(), restoreEx.Message)
                 End Try
                 If webEx.Response IsNot Nothing Then
 
                     ' When the server returned a body, that body becomes the exception message
                     ' instead of the WebException text.
-                    Dim response As HttpWebResponse = CType(webEx.Response, HttpWebResponse)
-
-                    Dim responseStream As Stream = response.GetResponseStream()
-
-                    Dim reader As New StreamReader(responseStream)
-
-                    Dim responseText As String = reader.ReadToEnd()
+                    Dim responseText As String
+                    Using response As HttpWebResponse = CType(webEx.Response, HttpWebResponse)
+                        Using responseStream As Stream = response.GetResponseStream()
+                            Using reader As New StreamReader(responseStream)
+                                responseText = reader.ReadToEnd()
+                            End Using
+                        End Using
+                    End Using
 
 
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.UploadWebErrorFormat(), fileName, folderUrl, webEx.Message)
@@ -508,7 +509,17 @@ Partial Public Class ContentSynchronizer
                     Throw New Exception(webEx.Message)
                 End If
             Catch ex As Exception
-                ' Unlike the two handlers above, this one leaves the list settings as they are.
+                ' Like the two handlers above, this one restores the list settings first.
+                Try
+                    targetList.ForceCheckout = listDefinition.ForceCheckout
+                    targetList.EnableVersioning = listDefinition.EnableVersioning
+                    targetList.EnableMinorVersions = listDefinition.EnableMinorVersions
+                    targetList.EnableModeration = listDefinition.EnableModeration
+                    targetList.Update()
+                    context.ExecuteQuery()
+                Catch restoreEx As Exception
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.ErrorDetailFormat(), Res.ServerErrorLabel(), restoreEx.Message)
+                End Try
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.UploadFailedFormat(), fileName, folderUrl, ex.Message)
                 Throw New Exception(ex.Message)
             End Try
@@ -544,10 +555,6 @@ Partial Public Class ContentSynchronizer
 
                     templateFile = documentList.RootFolder.Files.AddTemplateFile(linkRewriter.ServerRelativeUrl, TemplateFileType.WikiPage)
 
-                    ' This is True only when a new page was added. It is set before the request
-                    ' runs, so it stays True if the ExecuteQuery below fails.
-                    templateCreated = True
-
                 Else
 
                     templateFile = context.Web.GetFileByServerRelativeUrl(linkRewriter.ServerRelativeUrl)
@@ -557,6 +564,8 @@ Partial Public Class ContentSynchronizer
                 ' This sends the page creation before its list item is requested. A page already
                 ' present at that URL fails here.
                 context.ExecuteQuery()
+                ' This is True only when a new page was added, and is set once the request has run.
+                templateCreated = Not linkRewriter.FileExists
                 Dim templateItem As ListItem = templateFile.ListItemAllFields
                 context.Load(templateItem)
                 context.ExecuteQuery()
