@@ -177,9 +177,10 @@ Partial Public Class ContentSynchronizer
                             ElseIf columnDateKind.ContainsKey(key) Then
                                 Dim [culture] As New CultureInfo(currentListSettings.LocaleId)
                                 Dim [time] As DateTime = DateTime.Now
-                                ' The text is parsed with the current culture, not with the list's
-                                ' LocaleId.
-                                DateTime.TryParse(itemProperties(key), CultureInfo.CurrentCulture, DateTimeStyles.None, [time])
+                                ' The text is parsed with the list's LocaleId first, then with the
+                                ' current culture.
+                                Dim isDateParsed As Boolean = DateTime.TryParse(itemProperties(key), [culture], DateTimeStyles.None, [time]) OrElse
+                                    DateTime.TryParse(itemProperties(key), CultureInfo.CurrentCulture, DateTimeStyles.None, [time])
                                 If (String.Equals(SharePointDefinition.ResourceStrings.SPDtExpire(), key, StringComparison.InvariantCultureIgnoreCase) Or
                                 String.Equals(SharePointDefinition.ResourceStrings.SPDtStart(), key, StringComparison.InvariantCultureIgnoreCase) Or
                                 String.Equals(SharePointDefinition.ResourceStrings.SPPublishingExpirationDate(), key, StringComparison.InvariantCultureIgnoreCase)) Then
@@ -190,7 +191,7 @@ Partial Public Class ContentSynchronizer
                                 Else
                                     [time] = New DateTime([time].Ticks, DateTimeKind.Local)
                                 End If
-                                item(key) = [time]
+                                If isDateParsed Then item(key) = [time]
                             ElseIf multiselectlookfield.Contains(key) Then
                                 Dim currentfield As String = itemProperties(key)
                                 Dim url As New FieldUrlValue
@@ -334,17 +335,19 @@ Partial Public Class ContentSynchronizer
                 ' The response body becomes the new exception's message when it is not empty. The
                 ' log still records only ex.Message.
                 If ex.Response IsNot Nothing Then
-                    Dim httpWebResponse As Net.HttpWebResponse = ex.Response
-                    Dim streamResponse As System.IO.Stream = httpWebResponse.GetResponseStream()
-                    Dim [stream] As New System.IO.StreamReader(streamResponse)
-                    Dim customMessage As String = [stream].ReadToEnd()
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.UploadHeader(), SharePointDefinition.ResourceStrings.LibraryExceptionCustomMessage(),
-                                                    fileName, fileFolder, ex.Message)
-                    If (Not String.IsNullOrEmpty(customMessage)) Then
-                        Throw New Exception(customMessage)
-                    Else
-                        Throw New Exception(ex.Message)
-                    End If
+                    Using httpWebResponse As Net.HttpWebResponse = ex.Response
+                        Dim streamResponse As System.IO.Stream = httpWebResponse.GetResponseStream()
+                        Using [stream] As New System.IO.StreamReader(streamResponse)
+                            Dim customMessage As String = [stream].ReadToEnd()
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.UploadHeader(), SharePointDefinition.ResourceStrings.LibraryExceptionCustomMessage(),
+                                                            fileName, fileFolder, ex.Message)
+                            If (Not String.IsNullOrEmpty(customMessage)) Then
+                                Throw New Exception(customMessage)
+                            Else
+                                Throw New Exception(ex.Message)
+                            End If
+                        End Using
+                    End Using
                 Else
                     Throw New Exception(ex.Message)
                 End If
