@@ -242,9 +242,10 @@ Namespace App.SharePointSync
                         buffer.Write(bytes, 0, result)
                     End While
                 Catch ex As Exception
-                    ' On a read error the bytes copied so far are still returned, so a truncated
-                    ' template can reach the upload without any exception in the caller.
+                    ' On a read error the failure is logged and rethrown, so the caller skips
+                    ' this template instead of uploading a partial copy.
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.ead(), SharePointDefinition.ResourceStrings.era(), ex.Message)
+                    Throw
                 End Try
                 Return buffer.ToArray()
             End Using
