@@ -192,6 +192,8 @@ Partial Public Class ContentSynchronizer
             ' A numeric documentTemplate is passed as a document template type at creation.
             If (templateType = 101) AndAlso (Integer.TryParse(documentTemplate, documentTemplateType) = True) Then
                 creationInfo.DocumentTemplateType = Integer.Parse(documentTemplate)
+            Else
+                documentTemplateType = -1
             End If
 
             Dim spList As Microsoft.SharePoint.Client.List = Nothing
