@@ -110,7 +110,7 @@ Partial Public Class ContentSynchronizer
     ''' If the query fails, the ByRef outputs keep the values the caller passed in, and the failure
     ''' is logged with the list id.
     ''' </summary>
-    Friend Sub ReadListState(ByVal siteWeb As SiteManagement.SharePointWeb, ByVal listId As System.Guid, ByRef contentTypesEnabled As Boolean, ByRef onQuickLaunch As Boolean, ByVal lastItemModified As Date)
+    Friend Sub ReadListState(ByVal siteWeb As SiteManagement.SharePointWeb, ByVal listId As System.Guid, ByRef contentTypesEnabled As Boolean, ByRef onQuickLaunch As Boolean, ByRef lastItemModified As Date)
         Using context As ClientContext = siteWeb.Connection.GetClientContext(siteWeb.SiteUrl)
             Dim spList As List = context.Web.Lists.GetById(listId)
             context.Load(spList, Function(l) l.ContentTypesEnabled, Function(l) l.OnQuickLaunch, Function(l) l.LastItemModifiedDate)
@@ -181,6 +181,7 @@ Partial Public Class ContentSynchronizer
                                 matchedField = listDef.Fields.FindByDisplayNameAndName(viewField.DisplayName2, SharePoint_2003_Item_Form())
                             End If
                         End If
+                        If matchedField Is Nothing Then Continue For
                         ' This field is added only when the target list has moderation enabled.
                         If String.Equals(matchedField.Name, Document_Library_Display_Template(), StringComparison.InvariantCultureIgnoreCase) Then
                             If listDef.EnableModeration Then
@@ -226,7 +227,7 @@ Partial Public Class ContentSynchronizer
                 viewInfo.Paged = viewDef.IsPaged
                 ' ViewType names that Enum.Parse does not know throw ArgumentException, which also
                 ' ends in Nothing.
-                viewInfo.ViewTypeKind = CType(IIf(String.Equals(viewDef.ViewType, Calendar_Recurrence_View_Type(), StringComparison.InvariantCultureIgnoreCase), ViewType.Calendar Or ViewType.Recurrence, CType(System.Enum.Parse(GetType(ViewType), viewDef.ViewType, True), ViewType)), ViewType)
+                viewInfo.ViewTypeKind = CType(If(String.Equals(viewDef.ViewType, Calendar_Recurrence_View_Type(), StringComparison.InvariantCultureIgnoreCase), ViewType.Calendar Or ViewType.Recurrence, CType(System.Enum.Parse(GetType(ViewType), viewDef.ViewType, True), ViewType)), ViewType)
                 viewInfo.SetAsDefaultView = viewDef.IsDefault
                 viewInfo.PersonalView = viewDef.IsPersonalOnly
                 targetList.Views.Add(viewInfo)
