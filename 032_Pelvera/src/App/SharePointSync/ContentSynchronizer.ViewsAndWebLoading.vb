@@ -263,6 +263,7 @@ Partial Public Class ContentSynchronizer
                         ' ViewResult.List before a field is added. Any exception stops this loop,
                         ' but fields already added are still sent by the Update below.
                         For Each srcField As String In ViewResult.Messages
+                            dstField = String.Empty
                             For Each rd As FieldDefinition In DestinationFieldResult.Fields
                                 If [String].Equals(rd.Name, srcField, StringComparison.InvariantCultureIgnoreCase) Then
                                     dstField = rd.DisplayName2
@@ -282,6 +283,7 @@ Partial Public Class ContentSynchronizer
                                 icField = listProperty.Fields.FindField(dstField, srcField).Name
                                 If (Not viewFieldColl.Contains(icField)) Then
                                     spView.ViewFields.Add(icField)
+                                    viewFieldColl.Add(icField)
                                 End If
                             End If
                         Next
