@@ -33,7 +33,7 @@ Partial Public Class ContentSynchronizer
                     tid = SharePointConnection.SafeUnescapeUrl(site.SiteUrl)
                     Dim uri = New Uri(tid)
                     Dim tAuthority As String = uri.GetLeftPart(UriPartial.Authority)
-                    Dim tweb As SharePointWeb = New SharePointWeb(objWeb, Me._contextProvider, String.Concat(tAuthority, childWeb.ServerRelativeUrl))
+                    Dim tweb As SharePointWeb = New SharePointWeb(childWeb, Me._contextProvider, String.Concat(tAuthority, childWeb.ServerRelativeUrl))
                     Return tweb
 
                 End If
@@ -83,11 +83,11 @@ Partial Public Class ContentSynchronizer
                 ' populated.
                 site.ClientContext.Load(props, Function(s) s.PersonalUrl)
                 site.ClientContext.ExecuteQuery()
+                personal = props.PersonalUrl
             Catch ex3 As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ead(), ResourceStrings.LogMessages.ekb(), ResourceStrings.LogMessages.ekc(), ex3.Message)
             End Try
         End If
-        personal = props.PersonalUrl
         Return personal
     End Function
 
@@ -145,7 +145,7 @@ Partial Public Class ContentSynchronizer
                     Case UserIDQueryType.Automatic
                         Return user.LoginName
                     Case UserIDQueryType.DisplayName
-                        Return user.LoginName
+                        Return user.Title
                     Case UserIDQueryType.Email
                         Return user.Email
                     Case UserIDQueryType.ID
@@ -280,6 +280,7 @@ Partial Public Class ContentSynchronizer
             siteCreateInfo.Template = template
             siteCreateInfo.StorageMaximumLevel = 100
             siteCreateInfo.UserCodeMaximumLevel = 50
+            siteCreateInfo.TimeZoneId = timeZoneId
             Dim sdo As Microsoft.Online.SharePoint.TenantAdministration.SpoOperation = tenant.CreateSite(siteCreateInfo)
             ctx.Load(tenant)
             ' IsComplete must be loaded before the loop reads it. RefreshLoad then re-requests the
