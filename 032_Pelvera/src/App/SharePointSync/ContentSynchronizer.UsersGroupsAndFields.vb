@@ -14,8 +14,9 @@ Partial Public Class ContentSynchronizer
     Friend Function CreateAlert(ByVal odata As SharePointWeb, ByVal listId As Guid, ByVal ItemId As Integer, ByVal title As String, ByVal alertKind As Integer, ByVal ddchannel As Integer, ByVal eventtype As Integer, ByVal template As String, ByVal frequency As Integer, ByVal alerttime As String, ByVal alwayNotify As Boolean, ByVal userid As Integer) As String
         ' An empty string means success. Otherwise the exception message is returned.
         Dim output As String = ""
+        Dim spContext As Object = Nothing
         Try
-            Dim spContext As Object = odata.oaEI1.yv(odata.SiteUrl)
+            spContext = odata.oaEI1.yv(odata.SiteUrl)
             Dim ocList As List = spContext.Web.Lists.GetById(listId)
             spContext.Load(ocList)
             spContext.ExecuteQuery()
@@ -54,6 +55,10 @@ Partial Public Class ContentSynchronizer
             ' traced.
             ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.ead(), SharePointDefinition.ResourceStrings.ehv(), ItemId, title, userid, ex.Message)
             output = ex.Message
+        Finally
+            If spContext IsNot Nothing Then
+                spContext.Dispose()
+            End If
         End Try
         Return output
     End Function
@@ -145,7 +150,7 @@ Partial Public Class ContentSynchronizer
                             spContext.Web.RoleAssignments.Add(spContext.Web.SiteGroups.GetByName(securityGroup.LoginName), bindingCollection)
                             spContext.ExecuteQuery()
                         End If
-                        AddUsersToGroup(securityGroup.Members, securityGroup.Group, spContext, members)
+                        AddUsersToGroup(securityGroup.Members, securityGroup.Group, spContext, members, errMsg)
                     Catch ex As Exception
                         errMsg = SharePointDefinition.ResourceStrings.efy() & securityGroup.LoginName & SharePointDefinition.ResourceStrings.efj()
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.efw(), SharePointDefinition.ResourceStrings.egd(), errMsg, ex.Message)
@@ -274,8 +279,9 @@ Partial Public Class ContentSynchronizer
                         spContext.Load(clent)
                         spContext.ExecuteQuery()
                     Catch ex As Exception
-                        ' When the list cannot be loaded, no field is queued and no message is
-                        ' added.
+                        ' When the list cannot be loaded, no field is queued and an error message
+                        ' is added.
+                        lsterror.Add(SharePointDefinition.ResourceStrings.efr() & ex.Message + SharePointDefinition.ResourceStrings.efj())
                         bcontinue = False
                     End Try
                 End If
