@@ -70,6 +70,8 @@ Namespace App.SharePointSync
                     Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ContentSynchronizerSource(), ResourceStrings.LogMessages.DownloadFileFailed(), ex.Message, uri)
 
                     Return False
+                Finally
+                    If _fileStream IsNot Nothing Then _fileStream.Dispose()
                 End Try
             End Using
         End Function
@@ -90,6 +92,8 @@ Namespace App.SharePointSync
                 Catch ex As Exception
                     Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ContentSynchronizerSource(), ResourceStrings.LogMessages.DownloadFileFailed(), ex.Message, uri)
 
+                Finally
+                    If _fileStream IsNot Nothing Then _fileStream.Dispose()
                 End Try
             End Using
             ' Nothing means the download failed and has already been logged.
