@@ -140,12 +140,18 @@ Namespace App.SharePointSync
                                     End If
                                     Exit Sub
                                 Else
+                                    _isCollecting2 = False
+                                    _collecting = False
+                                    _request.OnEndCollect(ListItemCollectState.EndByError)
                                     _completedEvent.[Set]()
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.eei(), ResourceStrings.LogMessages.ecc(), ResourceStrings.LogMessages.ijb(), ResourceStrings.LogMessages.ijd(), _
                                     _request.Url, _request.RelativeUrl)
                                     Exit Sub
                                 End If
                             Else
+                                _isCollecting2 = False
+                                _collecting = False
+                                _request.OnEndCollect(ListItemCollectState.EndByError)
                                 _completedEvent.[Set]()
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.eei(), ResourceStrings.LogMessages.ecc(), ResourceStrings.LogMessages.ijb(), ResourceStrings.LogMessages.ije(), _
                                 _request.Url, _request.RelativeUrl)
@@ -195,7 +201,11 @@ Namespace App.SharePointSync
 
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.eei(), ResourceStrings.LogMessages.ihl(), ResourceStrings.LogMessages.ijn())
 
-
+                        _isCollecting2 = False
+                        If _collecting Then
+                            _collecting = False
+                            _request.OnEndCollect(ListItemCollectState.EndByError)
+                        End If
                         _completedEvent.[Set]()
                     End Try
                     Exit Sub
@@ -214,15 +224,17 @@ Namespace App.SharePointSync
                         _batchIndex = _batchIndex + 1
                         If _batchIndex < _batchCount Then
 
-                            ' The next request is issued before this batch is merged, so a later
-                            ' completion can merge while this one does. The lock in MergeResult
-                            ' serializes those merges.
+                            ' This batch is merged before the next request is issued, so a later
+                            ' completion never merges while this one does. A failed merge ends
+                            ' the run through the Catch below.
+                            Dim mergeErr As String = MergeResult(e.Result)
+                            If mergeErr.Length > 0 Then Throw New InvalidOperationException(mergeErr)
                             RequestNextBatch()
-                            MergeResult(e.Result)
 
                         ElseIf _batchIndex = _batchCount Then
 
-                            MergeResult(e.Result)
+                            Dim mergeErr As String = MergeResult(e.Result)
+                            If mergeErr.Length > 0 Then Throw New InvalidOperationException(mergeErr)
                             CollectListItems()
                         End If
                     End If
