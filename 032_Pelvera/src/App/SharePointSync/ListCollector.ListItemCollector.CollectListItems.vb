@@ -77,6 +77,7 @@ Namespace App.SharePointSync
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName(), CollectErrorLocation(), ex.Message)
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName(), CollectErrorLocation(), $"{LogDetailPrefix()}{Me._errorBatchIndex}{LogPositionSuffix()}")
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName(), CollectErrorLocation(), $"{LogDetailPrefix()}{Me._rootElement.InnerXml}{LogXmlSuffix()}")
+                            Throw
                         End Try
 
                         If _batchCount = _batchIndex Then
