@@ -126,6 +126,7 @@ Namespace App.SharePointSync
 
                         Catch ex As Exception
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.iha(), SharePointDefinition.ResourceStrings.ecc(), SharePointDefinition.ResourceStrings.џ(), ex.Message)
+                            Throw
                         End Try
 
                     End If
@@ -591,8 +592,8 @@ Namespace App.SharePointSync
                     _batchElement2.InnerXml = _queryBatches(_batchIndex)
                     Dim listGuid As Guid = request.ListGuid
                     Dim strListName As String = listGuid.ToString()
-                    ' On a busy collection this returns without fetching. The callers further up
-                    ' the recursion still merge the batches they already received.
+                    ' On a busy collection this returns without fetching. The batches already
+                    ' received were merged by the callers further up the recursion.
                     If _context.IsCollectionBusy Then
 
                         Cancel()
@@ -605,14 +606,14 @@ Namespace App.SharePointSync
 
                         _batchIndex += 1
 
-                        ' The next batch is fetched before this one is merged, so results merge
-                        ' from last batch to first. CollectItems runs after the last batch merges
-                        ' but before the earlier ones do. Recursion depth equals the batch count.
+                        ' This batch is merged before the next one is fetched, so results merge
+                        ' from first batch to last. CollectItems runs after every batch has
+                        ' merged. Recursion depth equals the batch count.
                         If _batchIndex < _batchCount Then
 
-                            FetchBatch(request)
-
                             MergeResult(xmlNode)
+
+                            FetchBatch(request)
 
                         ElseIf _batchIndex = _batchCount Then
 
@@ -627,8 +628,8 @@ Namespace App.SharePointSync
                 Catch ex As WebException
 
                     ' WebException and all other failures are logged and swallowed, not rethrown.
-                    ' The enclosing frames still merge their own results. A failing MergeResult
-                    ' call is also caught by its own frame.
+                    ' The enclosing frames have already merged their own results. A failing
+                    ' MergeResult call is also caught by its own frame.
                     _isCollecting = False
 
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.dyp(), SharePointDefinition.ResourceStrings.ihd(), ex.Message)
