@@ -26,6 +26,7 @@ Namespace App.SharePointSync
             ''' </summary>
             Private Function CollectItems(ByVal Args As IListItemPaging) As Object
                 Dim itemsElement As XmlElement = Nothing
+                Dim itemsFailed As Boolean = False
                 Try
                     If _batchCount = _batchIndex Then
                         _isCollecting2 = False
@@ -304,6 +305,8 @@ Namespace App.SharePointSync
                                     Next
                                 End If
                             Catch ex As Exception
+                                _isCollecting = False
+                                itemsFailed = True
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ListItemsCategory(), ResourceStrings.LogMessages.CollectItemsErrorSource(), ex.Message)
                             Finally
                                 ' A pending correlation ends as a suspend. Unlike the completion
@@ -338,7 +341,9 @@ Namespace App.SharePointSync
                                         Dim endTime = DateTime.Now
                                         Dim span = endTime.Subtract(_startedAt)
                                         _collecting = False
-                                        If _context.IsCollectionBusy Then
+                                        If itemsFailed Then
+                                            CType(Args, ICollectListener).OnEndCollect(ListItemCollectState.EndByError)
+                                        ElseIf _context.IsCollectionBusy Then
                                             CType(Args, ICollectListener).OnEndCollect(ListItemCollectState.EndByCancel)
                                         Else
                                             CType(Args, ICollectListener).OnEndCollect(ListItemCollectState.EndByComplete)
@@ -625,6 +630,7 @@ Namespace App.SharePointSync
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.SearchCategory(), ResourceStrings.LogMessages.StartSearchErrorSource(), ex.Message)
+                    _completedEvent.Set()
                 End Try
             End Sub
 
@@ -662,6 +668,7 @@ Namespace App.SharePointSync
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.SearchCategory(), ResourceStrings.LogMessages.EnterpriseQueryErrorSource(), ex.Message)
+                    _completedEvent.Set()
                 End Try
 
             End Sub
