@@ -73,7 +73,7 @@ Partial Public Class ListCollector
                     If _queryAttempts < 5 Then
                         StartSearch(_request)
                         Exit Sub
-                    ElseIf _queryAttempts > 5 Then
+                    Else
                         _completedEvent.Set()
                         Exit Sub
                     End If
@@ -85,6 +85,7 @@ Partial Public Class ListCollector
 
                     Try
 
+                        _recordNodes = Nothing
                         _document = New Xml.XmlDocument()
                         _document.LoadXml(ResourceStrings.LogMessages.hfw() + message)
 
@@ -126,6 +127,11 @@ Partial Public Class ListCollector
                         ' Every record is passed to OnCollect with the total hit count, not with a
                         ' per-record count.
                         For index As Integer = 0 To _recordNodes.Count - 1
+                            pathValue = String.Empty
+                            titleValue = String.Empty
+                            ownerValue = String.Empty
+                            createdValue = DateTime.MinValue
+                            modifiedValue = DateTime.MinValue
 
                             Try
                                 Dim resultElement As Xml.XmlElement = _recordNodes.Item(index)
