@@ -101,7 +101,7 @@ Namespace App.SharePointSync
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.ResolveObjectFailed(), sUrl, ex.Message)
             Finally
-                If oWeb IsNot Nothing Then
+                If oWeb IsNot Nothing AndAlso oResult IsNot oWeb Then
                     oWeb.Reset()
                     oWeb.Dispose()
                     oWeb = Nothing
@@ -401,16 +401,20 @@ Namespace App.SharePointSync
                         ' XmlTextWriter creates or overwrites the file at FolderPath and encodes
                         ' it as UTF-8.
                         xDocument = New XmlTextWriter(FolderPath, System.Text.Encoding.UTF8)
-                        xDocument.Formatting = Formatting.Indented
-                        ' WriteContentTo writes only the children of the returned node, so the
-                        ' file holds the list entries without the enclosing element.
-                        oXMLList.WriteContentTo(xDocument)
+                        Try
+                            xDocument.Formatting = Formatting.Indented
+                            ' WriteContentTo writes only the children of the returned node, so the
+                            ' file holds the list entries without the enclosing element.
+                            oXMLList.WriteContentTo(xDocument)
 
-                        If Not xDocument Is Nothing Then
-                            xDocument.Flush()
+                            If Not xDocument Is Nothing Then
+                                xDocument.Flush()
+                                xDocument.Close()
+                                Return
+                            End If
+                        Finally
                             xDocument.Close()
-                            Return
-                        End If
+                        End Try
                     Else
                         oWebCollectionMeta.OnPrepareCollect(oXMLList.ChildNodes.Count)
                         For Each oListRoot As XmlNode In oXMLList
@@ -447,6 +451,8 @@ Namespace App.SharePointSync
                             Exit For
                         End If
 
+                        bHiddenList = False
+                        _sLocation = String.Empty
                         _intbasetype = CInt(oListRoot.Attributes(Res.ServerTemplateAttribute()).Value)
                         iBaseType = CInt(oListRoot.Attributes(Res.BaseTypeAttribute()).Value)
                         bHidden = CBool(oListRoot.Attributes(Res.HiddenAttribute()).Value)
@@ -521,7 +527,7 @@ Namespace App.SharePointSync
                                     End If
                                 End If
                             Catch ex As Exception
-
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog(Res.LogSource(), Res.ListLocationFailed(), Res.ListLocationPrefix(), ex.Message, oListRoot.OuterXml)
                             End Try
 
                             ' The list definition is loaded for every collected list so that
