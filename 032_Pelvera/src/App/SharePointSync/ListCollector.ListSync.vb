@@ -56,7 +56,7 @@ Partial Public Class ListCollector
             End If
 
         Catch soapEx As Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_LIST, New String() {soapEx.Message, soapEx.Detail.InnerText})
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_LIST, New String() {soapEx.Message, If(soapEx.Detail Is Nothing, String.Empty, soapEx.Detail.InnerText)})
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_LIST, ex.Message)
@@ -389,6 +389,7 @@ Partial Public Class ListCollector
                     enumertor = elVersions.GetEnumerator
                     Do While enumertor.MoveNext
                         elVersion = CType(enumertor.Current, Xml.XmlElement)
+                        format = Nothing
 
                         Try
                             If elVersion.HasAttribute(DESConstants.EF_ATTRIBUTE_FILEREF) Then
