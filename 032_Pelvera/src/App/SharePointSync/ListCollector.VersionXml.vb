@@ -49,6 +49,7 @@ Namespace App.SharePointSync
                 Throw New CollectionException(ResourceStrings.LogMessages.VersionRetrievalFailed(), soapEx)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.LogSource(), ResourceStrings.LogMessages.EnrichVersionsLog(), ex.Message, item.Url, item.RelativeUrl, item.ServerRelativeUrl, item.ItemID)
+                Throw New CollectionException(ResourceStrings.LogMessages.VersionRetrievalFailed(), ex)
             Finally
                 ' This runs after both success and failure, so the proxy is disposed before any
                 ' XML processing starts.
@@ -197,13 +198,13 @@ Namespace App.SharePointSync
                             End Try
 
                             For Each itemVersionNode In itemVersionNodes
+                                itemProperties = Nothing
                                 Try
                                     If itemVersionNode.HasAttribute(labelAttributeName) Then
                                         itemVersionLabel = itemVersionNode.Attributes(labelAttributeName).Value
-                                        ' itemProperties is not reset per node. A label that
+                                        ' itemProperties is reset per node. A label that
                                         ' neither starts with the current-version marker nor is
-                                        ' found in versionMap reuses the table from the previous
-                                        ' node.
+                                        ' found in versionMap gets Nothing.
                                         If itemVersionLabel.StartsWith(ResourceStrings.LogMessages.CurrentVersionMarker()) Then
                                             itemProperties = Nothing
                                         ElseIf versionMap.ContainsKey(ResourceStrings.LogMessages.VersionKeyPrefix() & itemVersionLabel) Then
@@ -400,7 +401,7 @@ Namespace App.SharePointSync
                             rowsElement = document.CreateElement(ResourceStrings.LogMessages.RowsElement())
                             rowElement = document.CreateElement(ResourceStrings.LogMessages.RowElement())
                             ' Versions are visited in reverse document order.
-                            For index = versionNodes.Count To 1 Step -1
+                            For index = versionNodes.Count - 1 To 0 Step -1
                                 versionElement = Nothing
                                 Try
                                     versionElement = DirectCast(versionNodes(index), XmlElement)
@@ -438,7 +439,7 @@ Namespace App.SharePointSync
                                         End If
                                         ' Assigning InnerXml replaces the previous row, so each
                                         ' result gets the row parsed in this iteration.
-                                        rowsElement.InnerXml = String.Format(ResourceStrings.LogMessages.VersionRowFormat(), versionLabel, modifiedText, editor, versionElement.Attributes(ResourceStrings.LogMessages.ModifiedAttribute()).Value, author)
+                                        rowsElement.InnerXml = String.Format(ResourceStrings.LogMessages.VersionRowFormat(), versionLabel, modifiedText, System.Security.SecurityElement.Escape(editor), versionElement.Attributes(ResourceStrings.LogMessages.ModifiedAttribute()).Value, System.Security.SecurityElement.Escape(author))
                                         item.OnCollect(New CollectResult(DirectCast(rowsElement.FirstChild, XmlElement), properties))
                                     End If
                                 Catch ex As Exception
