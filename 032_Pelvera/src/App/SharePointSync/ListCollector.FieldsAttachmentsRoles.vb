@@ -297,6 +297,11 @@ Namespace App.SharePointSync
                 Next
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResText.LogSource(), ResText.CollectRolesLog(), ex.Message)
+            Finally
+                If Not (ugs Is Nothing) Then
+                    ugs.Dispose()
+                    ugs = Nothing
+                End If
             End Try
             Dim permissionService As Permissions = New Permissions()
             Try
@@ -427,6 +432,11 @@ Namespace App.SharePointSync
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResText.LogSource(), ResText.FeatureSoapLog(), soapex.Detail.InnerText)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResText.LogSource(), ResText.FeatureLog(), ex.Message)
+            Finally
+                If Not (websService Is Nothing) Then
+                    websService.Dispose()
+                    websService = Nothing
+                End If
             End Try
             Return isactive
 
@@ -439,6 +449,9 @@ Namespace App.SharePointSync
         ''' </summary>
         Friend Function GetListTitle(ByVal url As String, ByVal listGuid As String) As String
             Dim title As String = String.Empty
+            If Not (_listsClient Is Nothing) Then
+                _listsClient.Dispose()
+            End If
             _listsClient = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
 
             _listsClient.Url = SharePointConnection.BuildServiceUrl(url, SharePointConnection.ManagementType.List)
