@@ -140,10 +140,12 @@ Namespace App.SharePointSync
                         listXml = objLists.GetList(listGuid.ToString())
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.eei(), SharePointDefinition.ResourceStrings.ikx(), SharePointDefinition.ResourceStrings.ila())
                     End If
-                    ' Returning from inside this catch skips the title fallback, the URL fix-up
-                    ' and the cache update at the end, though the Finally block still disposes
-                    ' objLists.
-                    Return listXml
+                    ' When no element was obtained, returning from inside this catch skips the
+                    ' title fallback, the URL fix-up and the cache update at the end, though the
+                    ' Finally block still disposes objLists.
+                    If listXml Is Nothing Then
+                        Return listXml
+                    End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.eei(), SharePointDefinition.ResourceStrings.ikx(),
                                                         ex.Message, resolvedTitle, listGuid.ToString(),
@@ -159,7 +161,9 @@ Namespace App.SharePointSync
                         listXml = objLists.GetList(listGuid.ToString())
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.eei(), SharePointDefinition.ResourceStrings.ikx(), SharePointDefinition.ResourceStrings.ila())
                     End If
-                    Return listXml
+                    If listXml Is Nothing Then
+                        Return listXml
+                    End If
                 End Try
                 ' Without an exception GetList can still yield Nothing, so the lookup is retried
                 ' by resolvedTitle. If that also fails, listXml stays Nothing, the attribute read
