@@ -100,7 +100,7 @@ Namespace App.SharePointSync
                         result.Add(CType(vrsn, String))
                         response = spe.Detail.InnerText
                     Catch ex As Exception
-                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource(), ResourceStrings.DeleteVersionsMethod(), response)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource(), ResourceStrings.DeleteVersionsMethod(), ex.Message)
                     End Try
                     ' Removing the entry even after a failure is what ends the loop; without it
                     ' the same first item would be tried again forever. Remove drops the first
@@ -110,6 +110,8 @@ Namespace App.SharePointSync
                 End While
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource(), ResourceStrings.DeleteVersionsMethod(), ex.Message)
+            Finally
+                version.Dispose()
             End Try
 
             Return result
@@ -484,7 +486,7 @@ Namespace App.SharePointSync
                 ' The service response is logged on success as well as on failure.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource(), ResourceStrings.CreateContentTypeMethod(), response)
             Catch spe As SoapException
-                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource(), ResourceStrings.ListItemCommandMethod(), spe.Message, spe.Detail.InnerText, siteUrl, listName, displayName, addToView)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource(), ResourceStrings.CreateContentTypeMethod(), spe.Message, spe.Detail.InnerText, siteUrl, listName, displayName, addToView)
                 Throw New SharePointException(spe.Detail.InnerText, spe)
             Finally
                 If Not lists Is Nothing Then
