@@ -145,7 +145,9 @@ Partial Public Class ListCollector
                             listener.ViewGuid.ToString())(ResourceStrings.LogMessages.got)
                             ' This is a deep copy for the same reason: _batchElement2 is
                             ' overwritten for each batch.
-                            _clonedViewNode = _batchElement2.CloneNode(True)
+                            If _batchElement2 IsNot Nothing Then
+                                _clonedViewNode = _batchElement2.CloneNode(True)
+                            End If
                         Catch soapEx As SoapException
                             ' This reset makes the default view fields below apply after a failed
                             ' view lookup.
@@ -212,13 +214,13 @@ Partial Public Class ListCollector
                         ' the loop moves on to the next pair.
                         For Each listItemFieldElement As XmlElement In listItemSchema.ChildNodes
                             For Each viewField As XmlElement In _batchElement2
-                                Dim internalName As String = listItemFieldElement.Attributes(ResourceStrings.LogMessages.ekt).Value
                                 Try
+                                    Dim internalName As String = listItemFieldElement.Attributes(ResourceStrings.LogMessages.ekt).Value
                                     If String.Equals(viewField.Attributes(ResourceStrings.LogMessages.ekt).Value.Trim(),
                                                     internalName.Trim(),
                                                     StringComparison.
                                                     InvariantCultureIgnoreCase) Then
-                                        Dim metadataFilterFieldValue As String
+                                        Dim metadataFilterFieldValue As String = Nothing
                                         Dim displayName As String = listItemFieldElement.Attributes(ResourceStrings.LogMessages.efn).Value
                                         Dim fieldType As String = listItemFieldElement.Attributes(ResourceStrings.LogMessages.egy).Value
                                         Dim hasFlagAttribute As Boolean = listItemFieldElement.HasAttribute(ResourceStrings.LogMessages.hew)
@@ -284,7 +286,7 @@ Partial Public Class ListCollector
                                                     internalName,
                                                     StringComparison.
                                                     InvariantCultureIgnoreCase) Then
-                                            Dim metadataFilterFieldValue As String
+                                            Dim metadataFilterFieldValue As String = Nothing
                                             Dim fieldType As String = fieldElement.Attributes(ResourceStrings.LogMessages.egy).Value
                                             Dim hasFlagAttribute As Boolean = fieldElement.HasAttribute(ResourceStrings.LogMessages.hew)
                                             Dim hasFilterAttribute As Boolean = fieldElement.HasAttribute(ResourceStrings.LogMessages.eld)
@@ -470,10 +472,10 @@ Partial Public Class ListCollector
                         End If
                     End If
                     ' InnerXml is reparsed on every set, so the concatenation must form
-                    ' well-formed XML. _currentUrl and _closingTag are inserted unescaped.
+                    ' well-formed XML. _currentUrl is escaped; _closingTag is inserted as markup.
                     _rootElement.InnerXml = _rootElement.InnerXml &
                                 ResourceStrings.LogMessages.hft &
-                                _currentUrl & ResourceStrings.LogMessages.hfu & _closingTag
+                                System.Security.SecurityElement.Escape(_currentUrl) & ResourceStrings.LogMessages.hfu & _closingTag
                     Try
                         ' EndsWith compares with case, while LastIndexOf ignores case. A URL
                         ' ending in the name, such as "root/web" with name "web", becomes "root/"
