@@ -10,7 +10,7 @@ Namespace App.SharePointSync
 
 #Region "Fields for Worker class"
 
-            Private _sourceTarget As ICollectListener
+            Private _sourceTarget As IListItemPaging
             Private _operationId As Guid = Nothing
             Private _bindingTarget As Object = New XmlDocument
             Private _errorMessage As String
