@@ -92,12 +92,15 @@ Namespace App.SharePointSync
                     proxy.UploadData(New Uri(webTitleUrl), fileContents)
                     Return String.Empty
                 Catch ex As WebException
+                    sElement = ex.Message
                     If ex.Response IsNot Nothing Then
                         Dim oResponse As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
                         Dim responseUrl As String = oResponse.ResponseUri.AbsolutePath
                         Dim oResponseStream As Stream = oResponse.GetResponseStream()
                         Dim responseReader As StreamReader = New StreamReader(oResponseStream)
                         Dim responseText As String = responseReader.ReadToEnd()
+                        responseReader.Close()
+                        oResponse.Close()
 
                         Try
                             Dim doc As XmlDocument = New XmlDocument()
@@ -121,12 +124,12 @@ Namespace App.SharePointSync
 
                     End If
 
-                    Return False
+                    Return sElement
 
                 Catch ex3 As Exception
                     sElement = ex3.Message
 
-                    Return False
+                    Return sElement
 
                 End Try
 
@@ -294,6 +297,7 @@ Namespace App.SharePointSync
                                     ' The codes checked here get exactly one more attempt. Passing
                                     ' False as the last argument stops any further retry, so there
                                     ' are never more than two attempts in total.
+                                    bIsStreamExecuted = False
                                     bStatus = UploadStreamWithRetry(destPath, strServerUrl, metadata, False)
                                     Exit Try
                                 End If
@@ -304,6 +308,7 @@ Namespace App.SharePointSync
                             ' attempt.
                             If bIsStreamExecuted AndAlso hrCode = -2147024891 Then
                                 _connection.MarkProbeFailed()
+                                bIsStreamExecuted = False
                                 bStatus = UploadStreamWithRetry(destPath, strServerUrl, metadata, False)
                             End If
                         End If
@@ -414,7 +419,7 @@ Namespace App.SharePointSync
                     ' One id ties together every piece of this upload. All three URL formats below
                     ' include it.
                     Dim ifileid As Guid = Guid.NewGuid()
-                    Dim offset As Integer = 0
+                    Dim offset As Long = 0
                     Dim iTotalReadLen As Int64 = 0
 
                     Dim istrcontent As System.IO.Stream = metadata
@@ -437,7 +442,9 @@ Namespace App.SharePointSync
 
                             If bisfirst Then
                                 gourl = String.Format(SharePointDefinition.ResourceStrings.itg(), webTitleUrl, strServerUrl, ifileid)
-                                proxy.UploadData(gourl, byteBuffer)
+                                Dim firstChunk(iRecordCount - 1) As Byte
+                                Array.Copy(byteBuffer, firstChunk, iRecordCount)
+                                proxy.UploadData(gourl, firstChunk)
                                 bisfirst = False
 
                                 ' This hook runs after the first piece and again in Finally. On a
@@ -449,7 +456,7 @@ Namespace App.SharePointSync
 
                                 strurl = String.Format(SharePointDefinition.ResourceStrings.ith(), webTitleUrl, strServerUrl, ifileid, offset)
 
-                                Dim lastChunk(0 To iRecordCount) As Byte
+                                Dim lastChunk(0 To iRecordCount - 1) As Byte
                                 Array.Copy(byteBuffer, lastChunk, lastChunk.Length)
 
                                 ' The session header is refreshed before each later piece, because
@@ -463,6 +470,7 @@ Namespace App.SharePointSync
 
                                 proxy.Headers(SharePointDefinition.ResourceStrings.ite()) = wcomponent
                                 proxy.UploadData(strurl, lastChunk)
+                                Exit Do
                             Else
                                 strurl = String.Format(SharePointDefinition.ResourceStrings.iti(), webTitleUrl, strServerUrl, ifileid, offset)
 
@@ -473,7 +481,9 @@ Namespace App.SharePointSync
                                 wcomponent = _connection.SitesXml
                                 proxy.oaEI1 = _connection
                                 proxy.Headers(SharePointDefinition.ResourceStrings.ite()) = wcomponent
-                                proxy.UploadData(strurl, byteBuffer)
+                                Dim midChunk(iRecordCount - 1) As Byte
+                                Array.Copy(byteBuffer, midChunk, iRecordCount)
+                                proxy.UploadData(strurl, midChunk)
                             End If
 
                             ' The offset advances by the bytes actually read. For example, after a
@@ -585,6 +595,7 @@ Namespace App.SharePointSync
                 End If
 
             Catch ex As Exception
+                errorDetail = ex.Message
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.µз(), SharePointDefinition.ResourceStrings.isu(), ex.Message)
             End Try
 
@@ -641,9 +652,10 @@ Namespace App.SharePointSync
                 Dim req As HttpWebRequest = DirectCast(WebRequest.Create(strurl), HttpWebRequest)
                 req.UseDefaultCredentials = True
                 req.Proxy.Credentials = CredentialCache.DefaultCredentials
-                Dim res As HttpWebResponse = DirectCast(req.GetResponse, System.Net.HttpWebResponse)
-                doc = New XmlDocument()
-                doc.Load(res.GetResponseStream)
+                Using res As HttpWebResponse = DirectCast(req.GetResponse, System.Net.HttpWebResponse)
+                    doc = New XmlDocument()
+                    doc.Load(res.GetResponseStream)
+                End Using
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.µз(), SharePointDefinition.ResourceStrings.µӨ(), ex.Message)
                 sErrorDetail = ex.Message
@@ -681,7 +693,6 @@ Namespace App.SharePointSync
                         Else
                             builder.AppendFormat(SharePointDefinition.ResourceStrings.fdy(), node.SelectSingleNode(SharePointDefinition.ResourceStrings.µҸ(), ns).InnerText)
                         End If
-                        Return builder.ToString
                     Next
 
                     Return builder.ToString
@@ -745,6 +756,7 @@ Namespace App.SharePointSync
                     Return String.Empty
                 End If
             Catch ex As Exception
+                osdom = ex.Message
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.µз(), SharePointDefinition.ResourceStrings.µӘ(), ex.Message)
             End Try
         End Function
@@ -1032,8 +1044,10 @@ Namespace App.SharePointSync
                             _listIds = _listIds + SharePointDefinition.ResourceStrings.env() + listContext.ListTitle
                             field = listContext.Fields(SharePointDefinition.ResourceStrings.ebn())
                             item = listContext.FindItemByField(field, itemId)
-                            _itemIds = _itemIds + SharePointDefinition.ResourceStrings.env() + item.jiy
-                            builder.AppendFormat(SharePointDefinition.ResourceStrings.µк(), item.jjb)
+                            If item IsNot Nothing Then
+                                _itemIds = _itemIds + SharePointDefinition.ResourceStrings.env() + item.jiy
+                                builder.AppendFormat(SharePointDefinition.ResourceStrings.µк(), item.jjb)
+                            End If
                         Else
                             ' The site map's values are compared and its keys returned. When
                             ' nothing matches, dialogUrl is used instead.
@@ -1109,9 +1123,10 @@ Namespace App.SharePointSync
                 webHTTPRequest.Credentials = _connection.Credentials
                 webHTTPRequest.Method = SharePointDefinition.ResourceStrings.ψ()
                 _connection.ApplyAuthentication(webHTTPRequest)
-                Dim WebHTTPResponse As HttpWebResponse = DirectCast(webHTTPRequest.GetResponse, System.Net.HttpWebResponse)
                 Dim xmlDoc As New XmlDocument()
-                xmlDoc.Load(WebHTTPResponse.GetResponseStream())
+                Using WebHTTPResponse As HttpWebResponse = DirectCast(webHTTPRequest.GetResponse, System.Net.HttpWebResponse)
+                    xmlDoc.Load(WebHTTPResponse.GetResponseStream())
+                End Using
                 Dim nodes As XmlNodeList = xmlDoc.GetElementsByTagName(SharePointDefinition.ResourceStrings.µж())
 
                 For Each nde As XmlNode In nodes
