@@ -71,7 +71,7 @@ Partial Public Class LoginForm
             ' with neither passes because IndexOf gives -1. The empty check must come first: for
             ' "" LastChar and both indexes are -1, which would match here and show the wrong
             ' message.
-            If (FirstBACKSLASHH = 0 OrElse FirstBACKSLASHH = LastChar OrElse FirstAt = 0 OrElse FirstAt = LastChar) Then
+            If (FirstBACKSLASHH = 0 OrElse PassCode.LastIndexOf("\"c) = LastChar OrElse FirstAt = 0 OrElse PassCode.LastIndexOf("@"c) = LastChar) Then
                 MessageBox.Show(ErrorMessages.PleaseCheckUserName, ErrorMessages.PleaseCheckUserNameCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
             End If
