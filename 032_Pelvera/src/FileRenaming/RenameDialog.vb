@@ -145,6 +145,8 @@ Partial Class RenameDialog
             End If
         Catch ex As IOException
             Return True
+        Catch ex As UnauthorizedAccessException
+            Return False
         End Try
         Return False
     End Function
