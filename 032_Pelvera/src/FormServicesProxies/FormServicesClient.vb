@@ -67,11 +67,14 @@ Namespace FormServicesProxies
                     request.Headers.Add(Comn.SoapHeader, Comn.JSONValue)
                 End If
             Catch ex As Exception
-                ' Any exception here is logged and not rethrown. If the base call itself failed,
-                ' Nothing is returned.
+                ' Any exception here is logged. If the base call itself failed, the exception is
+                ' rethrown.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Comn.FormsServicesWebServiceSoapOperationIdList.BrowserEnableUserFormTemplate, _
                                                                                             Comn.ExceptionLogMessageType, _
                                                                                             Comn.ExceptionLogMessage + ex.Message)
+                If request Is Nothing Then
+                    Throw
+                End If
             End Try
             Return request
         End Function
