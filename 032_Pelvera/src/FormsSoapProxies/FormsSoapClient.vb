@@ -34,7 +34,7 @@ Namespace FormsSoapProxies
 #Region "CUSTOM CODE - ADDING HEADER FOR WEBSERVICES"
         ''' <summary>
         ''' All requests pass through here and get the extra header. If the base call fails, the
-        ''' error is logged and Nothing is returned.
+        ''' error is logged and rethrown.
         ''' </summary>
         Protected Overrides Function GetWebRequest(ByVal uri As System.Uri) As System.Net.WebRequest
             Dim request As System.Net.WebRequest = Nothing
@@ -52,6 +52,7 @@ Namespace FormsSoapProxies
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Comn.FormService_Forms_SoapOperationIdList.GetFormCollection, _
                                                                                             Comn.ExceptionLogMessageType, _
                                                                                             Comn.ExceptionLogMessage + ex.Message)
+                Throw
             End Try
             Return request
         End Function
