@@ -49,8 +49,8 @@ Namespace Pelvera.SharePoint.Remoting.Admin
         
         ''' <summary>
         ''' Adds the header under the same name on both branches, so every request has it and only
-        ''' the value changes. Errors are logged, not rethrown. If the base call throws, Nothing is
-        ''' returned. If only the header fails, the request is returned without it.
+        ''' the value changes. Errors are logged. If the base call throws, the exception is
+        ''' rethrown. If only the header fails, the request is returned without it.
         ''' </summary>
         Protected Overloads Overrides Function [GetWebRequest](ByVal uri As Uri) As System.Net.WebRequest
             Dim w As System.Net.WebRequest = Nothing
@@ -65,6 +65,7 @@ Namespace Pelvera.SharePoint.Remoting.Admin
                 End If
             Catch ex As Exception
                 Global.Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Global.SharePointDefinition.ResourceStrings.ioq(), Global.SharePointDefinition.ResourceStrings.dyi(), Global.SharePointDefinition.ResourceStrings.dyj() & ex.Message)
+                If w Is Nothing Then Throw
             End Try
             Return w
         End Function
