@@ -52,9 +52,10 @@ Namespace Pelvera.SharePoint.Remoting.FormServiceManagement
                 End If
 
             Catch ex As Exception
-                ' Exceptions are logged and not rethrown. The caller gets whatever request existed
-                ' when the failure happened, which is Nothing if the base call itself failed.
+                ' Exceptions are logged and then rethrown, so the caller never receives a missing
+                ' or incomplete request.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.eab(), SharePointDefinition.ResourceStrings.dyi(), SharePointDefinition.ResourceStrings.dyj() & ex.Message)
+                Throw
             End Try
 
             Return w
