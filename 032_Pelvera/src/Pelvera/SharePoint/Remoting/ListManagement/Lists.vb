@@ -140,9 +140,12 @@ Namespace Pelvera.SharePoint.Remoting.ListManagement
                 End If
             Catch exp As Exception
                 ' Any exception raised while building the request or adding the header is written
-                ' to the active error log and not rethrown. The call goes on with whatever request
-                ' was obtained.
+                ' to the active error log. It is rethrown when no request was obtained; otherwise
+                ' the call goes on with the request that was obtained.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ListRequest.SoapExtension", "GetWebRequest", "Failed to add header:" + exp.Message)
+                If (request Is Nothing) Then
+                    Throw
+                End If
             End Try
             ' Each call builds a new request object, so adding the header cannot duplicate a value
             ' left over from an earlier call.
