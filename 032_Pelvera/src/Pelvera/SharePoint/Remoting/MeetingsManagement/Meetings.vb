@@ -91,7 +91,7 @@ Namespace Pelvera.SharePoint.Remoting.MeetingsManagement
                 ' the new value, the move away from a local endpoint can no longer be detected.
                 ' Default credentials are dropped only when the old URL is local, the new one is
                 ' not, and the caller never set UseDefaultCredentials. For example, with the
-                ' constructor-set port 8080 on the configured host and a new URL on port 80,
+                ' constructor-set port 8080 on localhost and a new URL on port 80,
                 ' credentials go off. Moving the other way never turns them on.
                 If (((Me.IsLocalFileSystemWebService(MyBase.Url) = true)  _
                             AndAlso (Me.useDefaultCredentialsSetExplicitly = false))  _
@@ -569,8 +569,8 @@ Namespace Pelvera.SharePoint.Remoting.MeetingsManagement
         End Sub
         
         ''' <summary>
-        ''' True only when the URL names a port of 1024 or above and its host equals the configured
-        ''' setting. Null returns False before any parsing.
+        ''' True only when the URL names a port of 1024 or above and its host is localhost.
+        ''' Null returns False before any parsing.
         ''' </summary>
         Private Function IsLocalFileSystemWebService(ByVal url As String) As Boolean
             If ((url Is Nothing)  _
@@ -581,7 +581,7 @@ Namespace Pelvera.SharePoint.Remoting.MeetingsManagement
             ' exception reaches the caller of the constructor or of the Url setter.
             Dim wsUri As System.Uri = New System.Uri(url)
             If ((wsUri.Port >= 1024)  _
-                        AndAlso (String.Compare(wsUri.Host, My.MySettings.Default.Pelvera_UpdateService_Service, System.StringComparison.OrdinalIgnoreCase) = 0)) Then
+                        AndAlso (String.Compare(wsUri.Host, "localHost", System.StringComparison.OrdinalIgnoreCase) = 0)) Then
                 Return true
             End If
             Return false
