@@ -108,11 +108,17 @@ Namespace Pelvera.SharePoint.Remoting
 
         Friend Sub ExtractItemIDFromSearchUrl(ByVal url As String, ByRef itemID As String)
             Try
-                ' Takes everything after the last "?ID=". For example, ".../DispForm.aspx?ID=7"
-                ' gives "7". Without a match, itemID is left unchanged.
+                ' Takes the text after the last "?ID=", up to the next "&". For example,
+                ' ".../DispForm.aspx?ID=7&Source=x" gives "7". Without a match, itemID is left
+                ' unchanged.
                 Dim p As Integer = url.LastIndexOf("?ID=")
                 If ((p > -1)) Then
-                    itemID = url.Substring((p + 4))
+                    Dim idValue As String = url.Substring((p + 4))
+                    Dim q As Integer = idValue.IndexOf("&")
+                    If ((q > -1)) Then
+                        idValue = idValue.Substring(0, q)
+                    End If
+                    itemID = idValue
                 Else
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "ExtractItemIDFromSearchUrl", url, "Could not find correct ID")
                 End If
@@ -472,7 +478,7 @@ Namespace Pelvera.SharePoint.Remoting
                                     Dim itemId As String = -1
                                     Try
                                         Me.relUrl = Me.searchedList.ServerRelativeUrl
-                                        Me.relUrl = Me.relUrl.Substring((Me.searchedList.ServerRelativeUrl.Length + 1))
+                                        Me.relUrl = srcAbsUrl.Substring((Me.web.Url.Length + 1))
                                     Catch exRelUrl As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb-ObjectSearchHandler", "OnSearch", "Determining relative url ", exRelUrl.Message)
                                     End Try
