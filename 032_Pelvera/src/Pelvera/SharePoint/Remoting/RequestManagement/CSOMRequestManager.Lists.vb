@@ -125,7 +125,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                     refUrl = item("FileRef").ToString()
                     If (Not item.FieldValues.TryGetValue("Title", title)) Then
-                        If item.FieldValues.TryGetValue("LinkTitle", title) Then
+                        If Not item.FieldValues.TryGetValue("LinkTitle", title) Then
                             item.FieldValues.TryGetValue("LinkTitleNoMenu", title)
                         End If
                     End If
@@ -357,6 +357,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         oList.Update()
                         context.ExecuteQuery()
                     End Using
+                    Return True
                 Else
                     Return False
                 End If
@@ -379,6 +380,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         libList.Update()
                         context.ExecuteQuery()
                     End Using
+                    Return True
                 Else
                     Return False
                 End If
@@ -391,7 +393,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' enableContentType keeps its incoming value if the query fails. The error is logged with
         ''' the list id.
         ''' </summary>
-        Friend Sub LoadListProperties(ByVal siteWeb As SPWeb, ByVal listId As Guid, ByRef enableContentType As Boolean, ByVal onQuickLaunch As Boolean)
+        Friend Sub LoadListProperties(ByVal siteWeb As SPWeb, ByVal listId As Guid, ByRef enableContentType As Boolean, ByRef onQuickLaunch As Boolean)
             Using context As ClientContext = siteWeb.RequestManager.CreateClientContext(siteWeb.Url)
                 Dim cList As List = context.Web.Lists.GetById(listId)
                 context.Load(cList, Function(l) l.ContentTypesEnabled, Function(l) l.OnQuickLaunch)
