@@ -341,6 +341,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 If www IsNot Nothing Then
                     www = Nothing
                 End If
+                clientContext.Dispose()
             End Try
         End Function
 
