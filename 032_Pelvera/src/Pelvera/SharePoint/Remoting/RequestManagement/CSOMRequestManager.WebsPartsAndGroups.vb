@@ -78,6 +78,7 @@ Partial Public Class CSOMRequestManager
                 clientContext.ExecuteQuery()
                 If Not (spWeb.HasUniqueRoleAssignments) Then
                     spWeb.BreakRoleInheritance(False, True)
+                    clientContext.ExecuteQuery()
 
                     Return False
                 Else
