@@ -66,14 +66,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Dim currentWeb As Web = context.Web
                     Dim targetList As List = Nothing
                     ' When a list title is given, the list is fetched first so a missing list
-                    ' stops everything before any column is queued. In that case the result has no
-                    ' messages.
+                    ' stops everything before any column is queued. In that case the result holds
+                    ' a single message.
                     If Not String.IsNullOrEmpty(listTitle) Then
                         Try
                             targetList = currentWeb.Lists.GetByTitle(listTitle)
                             context.ExecuteQuery()
                         Catch ex As Exception
                             canAdd = False
+                            messages.Add("Unable to get the List " & listTitle & "- [" & ex.Message & "]")
                         End Try
                     End If
                     If canAdd Then
@@ -426,13 +427,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     context.ExecuteQuery()
                 Catch webEx As WebException
                     ' A 403 is retried once, only for the federated provider and only after the
-                    ' context is refreshed. Other web errors are not rethrown, and the loop below
-                    ' then runs on the result.
-                    If DirectCast(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso ek.Provider = StsProvider.Federated Then
+                    ' context is refreshed. Other web errors are rethrown.
+                    Dim errorResponse As HttpWebResponse = TryCast(webEx.Response, HttpWebResponse)
+                    If errorResponse IsNot Nothing AndAlso errorResponse.StatusCode = HttpStatusCode.Forbidden AndAlso ek.Provider = StsProvider.Federated Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectSubWeb", "Retry", System.DateTime.Now)
                         ek.RefreshContext()
                         context.Load(subWebs)
                         context.ExecuteQuery()
+                    Else
+                        Throw
                     End If
                 End Try
                 Try
