@@ -90,11 +90,14 @@ Partial Public Class CSOMRequestManager
                 Catch webEx As Net.WebException
                     ' Only a 403 under the federated provider is retried, once, by refreshing
                     ' sign-in and reissuing the same query on the same context.
-                    If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso crm.Provider = STSProvider.Federated Then
+                    Dim webResponse As HttpWebResponse = TryCast(webEx.Response, HttpWebResponse)
+                    If webResponse IsNot Nothing AndAlso webResponse.StatusCode = HttpStatusCode.Forbidden AndAlso crm.Provider = STSProvider.Federated Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(CSOMRequestManager), "CollectList - extend", "Retry", DateTime.Now)
                         crm.RefreshContext()
                         lists = clientContext.LoadQuery(Of List)(listCollection.Include(Function(item) item.SchemaXml))
                         clientContext.ExecuteQuery()
+                    Else
+                        Throw
                     End If
                 End Try
 
