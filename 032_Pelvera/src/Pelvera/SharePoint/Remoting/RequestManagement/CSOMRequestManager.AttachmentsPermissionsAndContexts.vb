@@ -39,7 +39,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' Only a 403 under a federated provider is retried, once, after refreshing the
                     ' context; the same loads are queued again on this context before
                     ' re-executing.
-                    If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso _httpRequestManager.Provider = StsProvider.Federated Then
+                    If webEx.Response IsNot Nothing AndAlso CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso _httpRequestManager.Provider = StsProvider.Federated Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectSubWeb", "Retry", DateTime.Now)
                         _httpRequestManager.RefreshContext()
                         If parentweb.RequestManager.VersionFamily > 2 Then
@@ -48,6 +48,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             coll = Context.LoadQuery(subwebs.Include(Function(item) item.Title, Function(item) item.ServerRelativeUrl, Function(item) item.Id))
                         End If
                         Context.ExecuteQuery()
+                    Else
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectSubWeb", webEx.Message)
+                        Return
                     End If
                 End Try
 
@@ -105,12 +108,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Catch webEx As WebException
                             ' Same single retry rule as for subwebs: only a 403 under a federated
                             ' provider, after RefreshContext.
-                            If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso _httpRequestManager.Provider = StsProvider.Federated Then
+                            If webEx.Response IsNot Nothing AndAlso CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso _httpRequestManager.Provider = StsProvider.Federated Then
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectListitemAttachments - item load", "Retry", DateTime.Now)
                                 _httpRequestManager.RefreshContext()
                                 context.Load(lstSource)
                                 context.Load(itmSource)
                                 context.ExecuteQuery()
+                            Else
+                                Throw
                             End If
                         End Try
 
@@ -125,12 +130,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             context.Load(fld.Files)
                             context.ExecuteQuery()
                         Catch webEx As WebException
-                            If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso _httpRequestManager.Provider = StsProvider.Federated Then
+                            If webEx.Response IsNot Nothing AndAlso CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso _httpRequestManager.Provider = StsProvider.Federated Then
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectListitemAttachments - Attachments load", "Retry", DateTime.Now)
                                 _httpRequestManager.RefreshContext()
                                 context.Load(fld)
                                 context.Load(fld.Files)
                                 context.ExecuteQuery()
+                            Else
+                                Throw
                             End If
                         End Try
 
@@ -211,11 +218,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Friend Function GetBingMapKey(ByVal spList As SPList) As String
             Dim key As String = String.Empty
             Try
-                Dim context As ClientContext = spList.ParentWeb.RequestManager.CreateClientContext(spList.ParentWeb.Url)
-                Dim web As Web = context.Web
-                context.Load(web.AllProperties)
-                context.ExecuteQuery()
-                key = CType(web.AllProperties("BING_MAPS_KEY"), String)
+                Using context As ClientContext = spList.ParentWeb.RequestManager.CreateClientContext(spList.ParentWeb.Url)
+                    Dim web As Web = context.Web
+                    context.Load(web.AllProperties)
+                    context.ExecuteQuery()
+                    key = CType(web.AllProperties("BING_MAPS_KEY"), String)
+                End Using
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("RestRequestManager", "GetKey", ex.Message)
             End Try
