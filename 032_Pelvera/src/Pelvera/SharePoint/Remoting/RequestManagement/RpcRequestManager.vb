@@ -93,7 +93,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' <summary>
         ''' Uploads with overwrite and folder creation, without keeping the file checked out.
         ''' fileVersion and filesize get "-1" when the reply lacks them, and errors are logged
-        ''' rather than thrown.
+        ''' and give False rather than being thrown.
         ''' </summary>
         Public Function UploadDocument(ByVal siteUrl As String, ByVal fileUrl As String, ByVal contentStream As Stream, ByVal comment As String, ByVal metadata As NameValueCollection, ByRef fileVersion As String, ByRef filesize As String, ByVal allowWriteStreamBuffering As Boolean) As Boolean
             Dim result As Boolean = True
@@ -134,6 +134,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 metadataParameters.Clear()
                 metadataParameters = Nothing
             Catch ex As Exception
+                result = False
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("RpcrequestManager", "UploadDocument", ex.Message)
             End Try
             Return result
@@ -207,9 +208,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' error is logged and gives False.
         ''' </summary>
         Friend Function DownloadVersionContent(ByVal fileUrl As String, ByVal writer As BinaryWriter) As Boolean
+            Dim inputStream As Stream = Nothing
+            Dim webClient As CookedWebClient = Nothing
             Try
-                Dim inputStream As Stream
-                Dim webClient As CookedWebClient
                 Dim bufferArray() As Byte
                 Dim readedBytes As Integer
                 webClient = New CookedWebClient()
@@ -233,6 +234,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("RpcrequestManager", "DownloadVersionContent", ex.Message, fileUrl)
                 Return False
             Finally
+                If inputStream IsNot Nothing Then
+                    inputStream.Close()
+                End If
+                If webClient IsNot Nothing Then
+                    webClient.Dispose()
+                End If
             End Try
         End Function
 
@@ -269,6 +276,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("RpcrequestManager", "DownloadVersionContent", ex.Message, fileUrl)
             Finally
+                If inputStream IsNot Nothing Then
+                    inputStream.Close()
+                End If
             End Try
             Return outputStream
         End Function
@@ -519,13 +529,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' Decides from a plain GET of siteUrl. The result is True unless the page contains
         ''' "ULSFileName=" or "An unexpected error has occurred". On an HTTP error, it is True
         ''' unless the error page contains "[HttpException]:". Access denied counts as True, and any
-        ''' other exception as False.
+        ''' other exception, or a web error without a response, as False.
         ''' </summary>
         Friend Function IsFrontPageEnabled(ByVal siteUrl As String) As Boolean
             Dim result As Boolean = False
             Dim httpWebReq As HttpWebRequest = Nothing
             Dim httpWebResp As HttpWebResponse = Nothing
-            Dim webStream As StreamReader
+            Dim webStream As StreamReader = Nothing
             Dim strURLResponse As String = String.Empty
             httpWebReq = CType(WebRequest.Create(siteUrl), HttpWebRequest)
             httpWebReq.Credentials = networkCredentials
@@ -554,18 +564,26 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("RpcRequestManager", "GetSharePointType", siteUrl, ex.Message)
             Catch ex As WebException
                 httpWebResp = CType(ex.Response, HttpWebResponse)
-                webStream = New StreamReader(httpWebResp.GetResponseStream())
-                strURLResponse = webStream.ReadToEnd()
-                If String.IsNullOrEmpty(ExtractHtmlString(strURLResponse, "[HttpException]:", False)) Then
-                    result = True
-                Else
-                    result = False
+                If httpWebResp IsNot Nothing Then
+                    webStream = New StreamReader(httpWebResp.GetResponseStream())
+                    strURLResponse = webStream.ReadToEnd()
+                    If String.IsNullOrEmpty(ExtractHtmlString(strURLResponse, "[HttpException]:", False)) Then
+                        result = True
+                    Else
+                        result = False
+                    End If
                 End If
             Catch ex As Exception
                 result = False
                 strURLResponse = ex.Message
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("RpcRequestManager", "GetSharePointType", siteUrl, ex.Message)
             Finally
+                If webStream IsNot Nothing Then
+                    webStream.Close()
+                End If
+                If httpWebResp IsNot Nothing Then
+                    httpWebResp.Close()
+                End If
             End Try
             Return result
         End Function
@@ -750,7 +768,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Private Sub FetchLocationBasedDefaults(ByVal siteUrl As String, ByRef defaultsXml As XmlDocument)
             Dim reader As StreamReader = Nothing
             Dim request As WebRequest
-            Dim response As WebResponse
+            Dim response As WebResponse = Nothing
             Dim responseStream As Stream = Nothing
             Dim strResponse As String = String.Empty
 
@@ -760,11 +778,20 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             requestManager.AssociateCredentialConfiguration(CType(request, HttpWebRequest))
             'Timeout need to set to highvalue
             request.Timeout = 1800000
-            response = request.GetResponse()
-            responseStream = response.GetResponseStream()
+            Try
+                response = request.GetResponse()
+                responseStream = response.GetResponseStream()
 
-            reader = New StreamReader(responseStream)
-            strResponse = reader.ReadToEnd()
+                reader = New StreamReader(responseStream)
+                strResponse = reader.ReadToEnd()
+            Finally
+                If reader IsNot Nothing Then
+                    reader.Close()
+                End If
+                If response IsNot Nothing Then
+                    response.Close()
+                End If
+            End Try
             defaultsXml = New XmlDocument()
             ' With no resolver, DTDs and external entities named by the page are not fetched.
             defaultsXml.XmlResolver = Nothing
@@ -2053,7 +2080,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 validMetadataName = XmlConvert.DecodeName(name)
 
                 If validMetadataName.StartsWith(metadataPrefix, StringComparison.InvariantCulture) Then
-                    validMetadataName = validMetadataName.Replace(metadataPrefix, "")
+                    validMetadataName = validMetadataName.Substring(metadataPrefix.Length)
                 End If
                 If String.Equals(validMetadataName, "Title", StringComparison.InvariantCultureIgnoreCase) Then
                     validMetadataName = "vti_title"
@@ -2517,15 +2544,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             If metadata IsNot Nothing Then
                 For Each name In metadata.Keys
                     Try
+                        metadataName = String.Empty
+                        If Not String.IsNullOrEmpty(metadata(name)) Then
+                            metadataName = HttpRequestManager.UrlEncode(metadata(name).Substring(0, 3)) & HttpRequestManager.UrlEncode(metadata(name).Substring(3))
+                        End If
+
                         If first Then
                             first = False
                         Else
                             sb.Append(";")
-                        End If
-
-                        metadataName = String.Empty
-                        If Not String.IsNullOrEmpty(metadata(name)) Then
-                            metadataName = HttpRequestManager.UrlEncode(metadata(name).Substring(0, 3)) & HttpRequestManager.UrlEncode(metadata(name).Substring(3))
                         End If
                         sb.Append(HttpRequestManager.UrlEncode(name) & ";" & metadataName)
                     Catch ex As Exception
@@ -2560,20 +2587,22 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             If metadata IsNot Nothing Then
                 For Each name In metadata.Keys
                     Try
+                        ' Three-character values starting with "T" are sent unchanged. Any other
+                        ' value keeps its first character, gets "R|", and then the text from index
+                        ' 3, so "SW|Report" becomes "SR|Report".
+                        Dim metaPair As String
+                        If metadata(name).StartsWith("T") AndAlso metadata(name).Length = 3 Then
+                            metaPair = HttpRequestManager.UrlEncode(name) & ";" & HttpRequestManager.UrlEncode(metadata(name).Substring(0, 3)) & HttpRequestManager.UrlEncode(metadata(name).Substring(3))
+                        Else
+                            metaPair = HttpRequestManager.UrlEncode(name) & ";" & HttpRequestManager.UrlEncode(metadata(name).Substring(0, 1)) & "R|" & HttpRequestManager.UrlEncode(metadata(name).Substring(3))
+                        End If
+
                         If first Then
                             first = False
                         Else
                             sb.Append(";")
                         End If
-
-                        ' Three-character values starting with "T" are sent unchanged. Any other
-                        ' value keeps its first character, gets "R|", and then the text from index
-                        ' 3, so "SW|Report" becomes "SR|Report".
-                        If metadata(name).StartsWith("T") AndAlso metadata(name).Length = 3 Then
-                            sb.Append(HttpRequestManager.UrlEncode(name) & ";" & HttpRequestManager.UrlEncode(metadata(name).Substring(0, 3)) & HttpRequestManager.UrlEncode(metadata(name).Substring(3)))
-                        Else
-                            sb.Append(HttpRequestManager.UrlEncode(name) & ";" & HttpRequestManager.UrlEncode(metadata(name).Substring(0, 1)) & "R|" & HttpRequestManager.UrlEncode(metadata(name).Substring(3)))
-                        End If
+                        sb.Append(metaPair)
                     Catch ex As Exception
                     End Try
                 Next
