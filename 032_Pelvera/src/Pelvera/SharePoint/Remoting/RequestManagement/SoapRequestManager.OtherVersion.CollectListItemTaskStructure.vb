@@ -143,7 +143,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 If Not (e.Error.InnerException Is Nothing) Then
                                     If TypeOf e.Error.InnerException Is SoapException Then
                                         Dim sex As SoapException = DirectCast(e.Error.InnerException, SoapException)
-                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", "Error-SoapInner", sex.Detail.InnerText)
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", "Error-SoapInner", If(sex.Detail IsNot Nothing, sex.Detail.InnerText, sex.Message))
                                     Else
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", "Error-Inner", e.Error.InnerException.Message)
                                     End If
@@ -152,15 +152,23 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 End If
                             End If
                         Catch ex As Exception
-                            ' A failure while handling the error is logged here, along with any
-                            ' inner exception. The nested Try keeps logging itself from throwing
-                            ' out of the handler.
+                            ' A failure while handling the error ends the collection with
+                            ' EndByError and is logged here, along with any inner exception. The
+                            ' nested Trys keep these steps from throwing out of the handler.
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", ex.Message)
+                            Try
+                                Me.isReinvoked = False
+                                Me.IsCollectListItemRequestExecuting = False
+                                Me.mCollectListItemRequest.OnEndCollect(ListItemCollectState.EndByError)
+                                Me.mAutoResetEvent.Set()
+                            Catch exc As Exception
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", "Error level handling", "Leaving control to calling application", exc.Message)
+                            End Try
                             Try
                                 If Not e.Error.InnerException Is Nothing Then
                                     If TypeOf e.Error.InnerException Is SoapException Then
                                         Dim sex As SoapException = DirectCast(e.Error.InnerException, SoapException)
-                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", "Catch-SoapInner", sex.Detail.InnerText)
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", "Catch-SoapInner", If(sex.Detail IsNot Nothing, sex.Detail.InnerText, sex.Message))
                                     Else
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItemCompleted", "Catch-Inner", e.Error.InnerException.Message)
                                     End If
@@ -184,17 +192,24 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Me.mNumberOfListItemsCollected += 1
 
                                 If Me.mNumberOfListItemsCollected < Me.mTotalNumberOfListItemsToCollect Then
-                                    ' Collect more list items.
-                                    Me.CollectAllListItems()
-                                    ' The next batch is requested before this result is merged.
+                                    ' This result is merged before the next batch is requested.
                                     ' MergeSoapResultData takes syncObject so that merges from two
                                     ' completions cannot interleave.
-                                    Me.MergeSoapResultData(e.Result)
+                                    Dim mergeMessage As String = Me.MergeSoapResultData(e.Result)
+                                    If Not String.IsNullOrEmpty(mergeMessage) Then
+                                        Throw New InvalidOperationException(mergeMessage)
+                                    End If
+                                    ' Collect more list items.
+                                    Me.CollectAllListItems()
                                 ElseIf (Me.mNumberOfListItemsCollected = Me.mTotalNumberOfListItemsToCollect) Then
                                     ' Enough list items have been collected.
                                     ' Merge the list items totally
-                                    Me.MergeSoapResultData(e.Result)
-                                    Me.CloseCollectAllItems()
+                                    Dim mergeMessage As String = Me.MergeSoapResultData(e.Result)
+                                    If String.IsNullOrEmpty(mergeMessage) Then
+                                        Me.CloseCollectAllItems()
+                                    Else
+                                        Throw New InvalidOperationException(mergeMessage)
+                                    End If
                                 End If
                             End If
                         Catch ex As Exception
