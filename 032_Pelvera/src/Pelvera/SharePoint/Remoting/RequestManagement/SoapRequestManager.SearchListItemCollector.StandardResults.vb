@@ -37,6 +37,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             isMatch = searchResult.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException")
                             If isMatch Then
                                 Me.EpQHT.SearchQuery.ErrorMessage = "Property doesn't exist or is used in a manner inconsistent with schema settings."
+                                Me._retryCount = 0
                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                             Else
 
@@ -149,6 +150,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' Each Properties element is one hit, and each hit is passed to
                             ' OnCollect.
                             For index As Integer = 0 To (Me.aej.Count - 1)
+                                title = String.Empty : path = String.Empty : contentClass = String.Empty
+                                created = DateTime.MinValue : modified = DateTime.MinValue
                                 Try
                                     propertiesElement = CType(Me.aej.Item(index), System.Xml.XmlElement)
 
