@@ -62,7 +62,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             "SoapRequestManager", _
                             "CollectWeb", _
                             soapEx.Message, _
-                            soapEx.Detail.InnerText, _
+                            If(soapEx.Detail Is Nothing, String.Empty, soapEx.Detail.InnerText), _
                             request.Url)
 
                 Throw New RemotingException("CollectSubWebs failed", soapEx)
@@ -123,18 +123,19 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' This creates or overwrites the file at outputFilePath. WriteContentTo
                         ' below writes only the child nodes, not the enclosing collection node.
                         xmlWriter = New XmlTextWriter(outputFilePath, System.Text.Encoding.UTF8)
+                        Try
+                            ' Do proper formatting.
+                            xmlWriter.Formatting = Formatting.Indented
 
-                        ' Do proper formatting.
-                        xmlWriter.Formatting = Formatting.Indented
+                            ' Write the document.
+                            listCollection.WriteContentTo(xmlWriter)
 
-                        ' Write the document.
-                        listCollection.WriteContentTo(xmlWriter)
-
-                        If (Not xmlWriter Is Nothing) Then
-                            ' Flush and close the file
+                            ' Flush the file
                             xmlWriter.Flush()
+                        Finally
+                            ' Close the file, also when writing fails.
                             xmlWriter.Close()
-                        End If
+                        End Try
                     Else
                         For Each listNode As System.Xml.XmlNode In listCollection
                             Try
@@ -209,10 +210,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' Lists with any other base type are dropped here without a log entry.
                             If (request.CollectLibrariesOnly) Then
                                 If (baseType = 1) Then
+                                    rootFolderUrl = String.Empty
                                     Try
-                                        ' Failures in this block are swallowed without logging and
-                                        ' the list is still reported, unlike the other branch,
-                                        ' which logs them.
+                                        ' Failures in this block are logged, as in the other branch,
+                                        ' and the list is still reported.
                                         rootFolderUrl = defaultViewUrl.Substring(0, defaultViewUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
                                         If (rootFolderUrl.EndsWith("Forms")) Then
                                             rootFolderUrl = rootFolderUrl.Substring(0, rootFolderUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
@@ -222,11 +223,18 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         ' with base type 1 are reported with it False.
                                         If (serverTemplate = 101) Then isDocumentLibrary = True
                                     Catch ex As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog( _
+                                                                           "SoapRequestManager", _
+                                                                           "CollectList-soap", _
+                                                                           "Inner loop libraries case ", _
+                                                                           ex.Message, _
+                                                                           listNode.OuterXml)
                                     End Try
 
                                     request.OnCollect(New ListRequestResult(title, listId, "", rootFolderUrl, webUrl, isDocumentLibrary, serverTemplate, baseType))
                                 End If
                             Else
+                                rootFolderUrl = String.Empty
                                 Try
                                     rootFolderUrl = defaultViewUrl.Substring(0, defaultViewUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
                                     If (rootFolderUrl.EndsWith("Forms")) Then rootFolderUrl = rootFolderUrl.Substring(0, rootFolderUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
@@ -256,7 +264,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                         "CollectList", _
                                         soapEx.Message, _
-                                        soapEx.Detail.InnerText)
+                                        If(soapEx.Detail Is Nothing, String.Empty, soapEx.Detail.InnerText))
 
                 Throw New RemotingException("CollectLists failed", soapEx)
 
@@ -309,18 +317,19 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If (Not String.IsNullOrEmpty(outputFilePath)) Then
                         xmlWriter = Nothing
                         xmlWriter = New XmlTextWriter(outputFilePath, System.Text.Encoding.UTF8)
+                        Try
+                            ' Do proper formatting.
+                            xmlWriter.Formatting = Formatting.Indented
 
-                        ' Do proper formatting.
-                        xmlWriter.Formatting = Formatting.Indented
+                            ' Write the document.
+                            listCollection.WriteContentTo(xmlWriter)
 
-                        ' Write the document.
-                        listCollection.WriteContentTo(xmlWriter)
-
-                        If Not (xmlWriter Is Nothing) Then
-                            ' Flush and close the file
+                            ' Flush the file
                             xmlWriter.Flush()
+                        Finally
+                            ' Close the file, also when writing fails.
                             xmlWriter.Close()
-                        End If
+                        End Try
 
                     Else
                         For Each listNode As System.Xml.XmlNode In listCollection
@@ -376,6 +385,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 If webUrl = String.Empty Then webUrl = "/"
                             End If
 
+                            rootFolderUrl = String.Empty
                             Try
                                 rootFolderUrl = defaultViewUrl.Substring(0, defaultViewUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
                                 If (rootFolderUrl.EndsWith("Forms")) Then rootFolderUrl = rootFolderUrl.Substring(0, rootFolderUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
@@ -418,7 +428,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                         "CollectList", _
                                         soapEx.Message, _
-                                        soapEx.Detail.InnerText)
+                                        If(soapEx.Detail Is Nothing, String.Empty, soapEx.Detail.InnerText))
 
                 Throw New RemotingException("CollectLists failed", soapEx)
 
@@ -473,7 +483,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                         "CollectListByCondition", _
                                         soapEx.Message, _
-                                        soapEx.Detail.InnerText)
+                                        If(soapEx.Detail Is Nothing, String.Empty, soapEx.Detail.InnerText))
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                         "CollectListByCondition", _
