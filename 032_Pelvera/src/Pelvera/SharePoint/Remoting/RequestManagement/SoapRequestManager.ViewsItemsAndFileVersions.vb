@@ -45,7 +45,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     For Each spView As View In viewCollection
                         Try
                             ' Each view costs its own ExecuteQuery round trip to load
-                            ' HtmlSchemaXml. A failure here ends up in the empty handler and skips
+                            ' HtmlSchemaXml. A failure here is logged and skips
                             ' only that view.
                             context.Load(spView)
                             context.ExecuteQuery()
@@ -83,6 +83,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 End Try
                             End If
                         Catch ex As Exception
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectView-CSOM", "Loading view", ex.Message)
                         End Try
                     Next
                 Finally
@@ -133,7 +134,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' SOAP faults are logged with their detail and rethrown as RemotingException.
                     ' Any other error is only logged, and the caller gets whatever was collected
                     ' before it.
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectView", ex.Message, ex.Detail.InnerText)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectView", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
                     Throw New RemotingException("CollectView failed", ex)
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectView", ex.Message)
@@ -249,7 +250,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me._manager.AssociateCredentialConfiguration(versionService, webUrl)
                 versionsElement = versionService.GetVersions(fileUrl)
             Catch ex As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, ex.Detail.InnerText, webUrl, fileUrl)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), webUrl, fileUrl)
                 ' Because this rethrows, the summing below runs only after a successful call or a
                 ' swallowed non-SOAP error.
                 Throw New RemotingException("CollectFileVersions failed: ", ex)
@@ -297,7 +298,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me._manager.AssociateCredentialConfiguration(versionService, request.Url)
                 versionsElement = versionService.GetVersions(request.RelativeUrl)
             Catch ex As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, ex.Detail.InnerText, _
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), _
                                                          request.Url, request.RelativeUrl, request.ServerRelativeUrl, request.ItemID)
                 Throw New RemotingException("CollectFileVersions failed: ", ex)
             Catch ex As Exception
