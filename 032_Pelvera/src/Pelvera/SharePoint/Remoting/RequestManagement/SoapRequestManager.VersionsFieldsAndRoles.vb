@@ -54,9 +54,10 @@ Partial Public Class SoapRequestManager
             liversions.AppendChild(CType(newVersion, XmlNode))
         Next
         ' Marks the first result by prefixing its version, so "3.0" becomes "@3.0". With no
-        ' versions, ChildNodes(0) is Nothing and the exception reaches the caller, because this
-        ' line sits outside the Try.
-        liversions.ChildNodes(0).Attributes("version").Value = "@" & liversions.ChildNodes(0).Attributes("version").Value
+        ' versions, nothing is marked.
+        If liversions.ChildNodes.Count > 0 Then
+            liversions.ChildNodes(0).Attributes("version").Value = "@" & liversions.ChildNodes(0).Attributes("version").Value
+        End If
         Try
             If (liversions IsNot Nothing) Then
                 Dim versionEnumerator As IEnumerator
@@ -225,7 +226,7 @@ Partial Public Class SoapRequestManager
                 End Try
             Next
         Catch ex As SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectField", ex.Message, ex.Detail.InnerText)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectField", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
             Throw New RemotingException("CollectField failed:", ex)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectField", ex.Message)
@@ -269,7 +270,7 @@ Partial Public Class SoapRequestManager
 
         Catch ex As SoapException
             ' SOAP faults are rethrown; other failures are only logged.
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFieldEx", ex.Message, ex.Detail.InnerText)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFieldEx", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
             Throw New RemotingException("CollectFieldEx failed", ex)
         Catch ex As Exception
 
@@ -343,7 +344,7 @@ Partial Public Class SoapRequestManager
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectAttachments", ex.Message)
             ' Only the fault detail text is kept. Non-SOAP exceptions propagate, but the Finally
             ' still disposes the service.
-            Throw New RemotingException(ex.Detail.InnerText)
+            Throw New RemotingException(If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
         Finally
             If listService IsNot Nothing Then
                 listService.Dispose()
