@@ -36,6 +36,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Next
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectRoleDefinition", ex.Message)
+            Finally
+                If Not userGroupService Is Nothing Then
+                    userGroupService.Dispose()
+                    userGroupService = Nothing
+                End If
             End Try
 
             Dim permissionService As New Pelvera.SharePoint.Remoting.PermissionManagement.Permissions()
@@ -138,7 +143,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 _manager.AssociateCredentialConfiguration(obj, url)
                 lresult = obj.GetView(listId.ToString, viewId.ToString)
             Catch exs As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetViewXmlResult", exs.Message, exs.Detail.InnerText, url, listId, viewId)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetViewXmlResult", exs.Message, If(exs.Detail IsNot Nothing, exs.Detail.InnerText, exs.Message), url, listId, viewId)
                 Throw New RemotingException("View details retrieval failed", exs)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetViewXmlResult", ex.Message, url, listId, viewId)
@@ -189,7 +194,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager",
                                       "LoadMetadata-Soap",
                                     exs.Message,
-                                    exs.Detail.InnerText,
+                                    If(exs.Detail IsNot Nothing, exs.Detail.InnerText, exs.Message),
                                     url,
                                     itemUrl)
             Catch ex As Exception
@@ -254,7 +259,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End If
             Catch exs As SoapException
                 ' For a FileRef lookup the trimmed key is logged.
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "LoadMetadata", exs.Message, exs.Detail.InnerText, url, itemKey)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "LoadMetadata", exs.Message, If(exs.Detail IsNot Nothing, exs.Detail.InnerText, exs.Message), url, itemKey)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "LoadMetadata", ex.Message, url, itemKey)
             Finally
@@ -311,7 +316,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Try
                     listResult = _lObj.GetList(listId.ToString)
                 Catch exs As SoapException
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", exs.Message, exs.Detail.InnerText, listTitle, listId.ToString, "Attempt1 failed - SOAP")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", exs.Message, If(exs.Detail IsNot Nothing, exs.Detail.InnerText, exs.Message), listTitle, listId.ToString, "Attempt1 failed - SOAP")
                     If retry Then
                         ' Blocks the calling thread for 10 seconds before the single second
                         ' attempt. A failure there is not retried again.
@@ -320,11 +325,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         listResult = _lObj.GetList(listId.ToString)
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", "Attempt2 success")
                     End If
-                    ' Both first-attempt handlers return from here, so the by-title fallback, the
-                    ' RootFolder fix-up and the cache update below never run after a first-attempt
-                    ' failure. With retry False this returns Nothing. If the second attempt
-                    ' throws, the outer handlers take it.
-                    Return listResult
+                    ' After a first-attempt failure both handlers continue to the by-title
+                    ' fallback, the RootFolder fix-up and the cache update below. If the second
+                    ' attempt throws, the outer handlers take it.
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", ex.Message, listTitle, listId.ToString, "Attempt1 failed")
                     If Not ex.InnerException Is Nothing Then
@@ -336,12 +339,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         listResult = _lObj.GetList(listId.ToString)
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", "Attempt2 success")
                     End If
-                    Return listResult
 
                 End Try
 
 
-                ' Only reached when GetList by ID returned Nothing without throwing.
+                ' Runs when GetList by ID gave Nothing, including after a failed first attempt
+                ' without retry.
                 If (listResult Is Nothing) Then
                     Try
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", "Start - Get list by title", listTitle)
@@ -404,7 +407,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                 End If
             Catch exs As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", exs.Message, exs.Detail.InnerText, url, listId)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListXmlResult", exs.Message, If(exs.Detail IsNot Nothing, exs.Detail.InnerText, exs.Message), url, listId)
                 ' With retry, the caller waits another 10 seconds before the RemotingException
                 ' reaches it.
                 If retry Then
@@ -470,7 +473,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager",
                                       "GetListItemID",
                                       exs.Message,
-                                      exs.Detail.InnerText,
+                                      If(exs.Detail IsNot Nothing, exs.Detail.InnerText, exs.Message),
                                       url,
                                       itemUrl,
                                       listId,
