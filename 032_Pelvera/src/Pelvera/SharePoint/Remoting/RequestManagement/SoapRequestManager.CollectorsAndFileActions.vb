@@ -156,7 +156,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "GetListItemVersionsXmlResult-soapexception",
-                    soapEx.Message, soapEx.Detail.InnerText, webUrl, listID, itemID, viewFields)
+                    soapEx.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), webUrl, listID, itemID, viewFields)
                 ' Each failure blocks the calling thread for 10 seconds before the method throws
                 ' or returns.
                 Thread.Sleep(10000)
@@ -256,11 +256,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me._manager.AssociateCredentialConfiguration(webs, web.Url)
 
                 Dim results As XmlElement = CType(webs.GetContentTypes(), System.Xml.XmlElement)
-                ' ctXml is replaced only after GetContentTypes succeeds. If that call throws, the
-                ' caller's ctXml is left as it was. If an exception escapes the loop, the closing
-                ' tag below is never appended.
-                ctXml = New StringBuilder()
-                ctXml.AppendLine("<ContentTypes>")
+                ' ctXml and contentTypes are updated only after the whole loop completes. If
+                ' GetContentTypes or the loop throws, the caller's ctXml and contentTypes are
+                ' left as they were.
+                Dim newCtXml As StringBuilder = New StringBuilder()
+                Dim newContentTypes As ArrayList = New ArrayList()
+                newCtXml.AppendLine("<ContentTypes>")
                 For Each ct As XmlElement In results
                     Dim contentTypeName As String = ct.Attributes("Name").Value
                     Dim contentTypeID As String = ct.Attributes("ID").Value
@@ -270,8 +271,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             System.Xml.XmlElement)
                         ' The same r instance goes to every SPContentType and keeps gaining text
                         ' after earlier ones are built.
-                        contentTypes.Add(New SPContentType(contentTypeName, contentTypeID, contentTypeDetails, r, web))
-                        ctXml.AppendLine(contentTypeDetails.OuterXml)
+                        newContentTypes.Add(New SPContentType(contentTypeName, contentTypeID, contentTypeDetails, r, web))
+                        newCtXml.AppendLine(contentTypeDetails.OuterXml)
                     Catch soapEx As SoapException
                         If (soapEx.Detail IsNot Nothing) Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(
@@ -295,7 +296,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' were fetched.
                     r.Add(ct.OuterXml)
                 Next
-                ctXml.AppendLine("</ContentTypes>")
+                newCtXml.AppendLine("</ContentTypes>")
+                ctXml = newCtXml
+                contentTypes.AddRange(newContentTypes)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
@@ -338,11 +341,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "CheckIn",
-                    soapEx.Message, soapEx.Detail.InnerText, webUrl, fileUrl, comments, checkInType)
+                    soapEx.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), webUrl, fileUrl, comments, checkInType)
 
-                ' SOAP faults are rethrown with the fault detail as the message. Any other
-                ' exception is logged and the method returns False.
-                Throw New RemotingException(soapEx.Detail.InnerText, soapEx)
+                ' SOAP faults are rethrown with the fault detail (or the fault message when there
+                ' is no detail) as the message. Any other exception is logged and the method
+                ' returns False.
+                Throw New RemotingException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), soapEx)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
@@ -385,9 +389,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "CheckOut",
-                    soapEx.Message, soapEx.Detail.InnerText, webUrl, fileUrl)
+                    soapEx.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), webUrl, fileUrl)
 
-                Throw New RemotingException(soapEx.Detail.InnerText, soapEx)
+                Throw New RemotingException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), soapEx)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
@@ -428,9 +432,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "UndoCheckOut",
-                    soapEx.Message, soapEx.Detail.InnerText, webUrl, fileUrl)
+                    soapEx.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), webUrl, fileUrl)
 
-                Throw New RemotingException(soapEx.Detail.InnerText, soapEx)
+                Throw New RemotingException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), soapEx)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
@@ -482,11 +486,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "CheckIn",
-                    soapEx.Message, soapEx.Detail.InnerText, webUrl)
+                    soapEx.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), webUrl)
 
                 ' Unlike the methods above, the SOAP fault is not attached as the inner exception
                 ' here.
-                Throw New RemotingException(soapEx.Detail.InnerText)
+                Throw New RemotingException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
@@ -503,8 +507,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Friend Function UpdateListProperties(ByVal webUrl As String, ByVal listId As String, ByVal propertiesToChange As Dictionary(Of String, Object)) As XmlNode
             Dim result As XmlNode = Nothing
+            Dim lists As Pelvera.SharePoint.Remoting.ListManagement.Lists = Nothing
             Try
-                Dim lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
+                lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     webUrl, HttpRequestManager.SPWebServiceManagementName.List)
@@ -530,13 +535,18 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "UpdateListProperties",
-                    soapEx.Detail.InnerText)
-                Throw New RemotingException(soapEx.Detail.InnerText)
+                    If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
+                Throw New RemotingException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "UpdateListProperties",
                     ex.Message)
+            Finally
+                If (lists IsNot Nothing) Then
+                    lists.Dispose()
+                    lists = Nothing
+                End If
             End Try
             Return result
         End Function
@@ -569,8 +579,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
                     "UpdateField",
-                    soapEx.Detail.InnerText)
-                Throw New RemotingException(soapEx.Detail.InnerText)
+                    If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
+                Throw New RemotingException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
             Finally
                 If (lists IsNot Nothing) Then
                     lists.Dispose()
