@@ -51,10 +51,13 @@ Partial Public Class SoapRequestManager
         Catch soapException As System.Web.Services.Protocols.SoapException
             ' The SOAP fault's Detail element carries the server-side message, which the outer
             ' Message does not include.
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebPartDocument", soapException.Detail.InnerText)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebPartDocument", If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message))
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebPartDocument", ex.Message)
         Finally
+            If Not webPartManager Is Nothing Then
+                webPartManager.Dispose()
+            End If
             webPartManager = Nothing
         End Try
         Return webPartDocument
@@ -143,8 +146,8 @@ Partial Public Class SoapRequestManager
             ' The service result is logged on success as well.
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateSiteColumns", resultNode.OuterXml)
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateSiteColumns", soapException.Message, soapException.Detail.InnerText, webUrl)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateSiteColumns", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             ' Disposing in Finally releases the proxy even when a fault is rethrown.
             If Not webManager Is Nothing Then
@@ -175,8 +178,8 @@ Partial Public Class SoapRequestManager
             returnValue = True
             Return returnValue
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddListFields", soapException.Message, soapException.Detail.InnerText, webUrl, listGuid, Nothing)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddListFields", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, listGuid, Nothing)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -207,8 +210,8 @@ Partial Public Class SoapRequestManager
             listResultSchema = CType(XmlSerializationManager(Of ListResultSchema).LoadXml(resultNode), ListResultSchema)
 
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddListFields", soapException.Message, soapException.Detail.InnerText, webUrl, listGuid, Nothing)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddListFields", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, listGuid, Nothing)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -240,8 +243,8 @@ Partial Public Class SoapRequestManager
             listResultSchema = CType(XmlSerializationManager(Of ListResultSchema).LoadXml(resultNode), ListResultSchema)
 
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateListColumns", soapException.Message, soapException.Detail.InnerText, webUrl, listGuid, viewGuid)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateListColumns", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, listGuid, viewGuid)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -273,8 +276,8 @@ Partial Public Class SoapRequestManager
             listResultSchema = CType(XmlSerializationManager(Of ListResultSchema).LoadXml(resultNode), ListResultSchema)
 
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListColumns", soapException.Message, soapException.Detail.InnerText, webUrl, listGuid, viewGuid)
-            Throw New RemotingException(soapException.Detail.InnerText)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListColumns", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, listGuid, viewGuid)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -315,8 +318,8 @@ Partial Public Class SoapRequestManager
             resultNode = CType(listManager.UpdateListItems(listGuid, resultElement), XmlElement)
 
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListItem", soapException.Message, soapException.Detail.InnerText, webUrl, folderPath, listGuid, listVersion)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListItem", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, folderPath, listGuid, listVersion)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -354,8 +357,8 @@ Partial Public Class SoapRequestManager
             resultElement = CType(XmlSerializationManager(Of XBatchListItemEx).GetXmlNode(itemNode, ""), XmlElement)
             resultNode = CType(listManager.UpdateListItems(listGuid, resultElement), XmlElement)
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListItem bulk", soapException.Message, soapException.Detail.InnerText, webUrl, folderPath, listGuid, listVersion)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListItem bulk", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, folderPath, listGuid, listVersion)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -397,8 +400,8 @@ Partial Public Class SoapRequestManager
             resultNode = CType(listManager.UpdateListItems(listGuid, folderElement), XmlElement)
 
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateFolder", soapException.Detail.InnerText, webUrl, listGuid, newFolderUrl, folderPath)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateFolder", If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, listGuid, newFolderUrl, folderPath)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -432,8 +435,8 @@ Partial Public Class SoapRequestManager
             ' The string returned by the service is logged and then returned to the caller.
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateListContentType", returnValue)
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateFolder", soapException.Message, soapException.Detail.InnerText, webUrl, listGuid, listContentTypeId, newContentType)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateFolder", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, listGuid, listContentTypeId, newContentType)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not listManager Is Nothing Then
                 listManager.Dispose()
@@ -465,8 +468,8 @@ Partial Public Class SoapRequestManager
             returnValue = webManager.CreateContentType(listContentTypeId, "0x01", listColumnsNode, contentTypesNode)
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateSiteContentType", returnValue)
         Catch soapException As System.Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateSiteContentType", soapException.Message, soapException.Detail.InnerText, webUrl, listContentTypeId)
-            Throw New RemotingException(soapException.Detail.InnerText, soapException)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateSiteContentType", soapException.Message, If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), webUrl, listContentTypeId)
+            Throw New RemotingException(If(soapException.Detail IsNot Nothing, soapException.Detail.InnerText, soapException.Message), soapException)
         Finally
             If Not webManager Is Nothing Then
                 webManager.Dispose()
