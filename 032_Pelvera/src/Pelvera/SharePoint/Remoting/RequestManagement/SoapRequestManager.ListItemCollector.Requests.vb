@@ -141,7 +141,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 End If
                             End If
                             If collectState.csj.ViewQuery.IncludeMandatoryColumns Then
-                                adl = adl & "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>"
+                                adl = adl & "<IncludeMandatoryColumns>TRUE</IncludeMandatoryColumns>"
                             Else
                                 adl = adl & "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>"
                             End If
@@ -164,7 +164,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' exception skips that fallback and reaches the outer handler, after
                             ' Finally has disposed the Views proxy.
                             acp = Nothing
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "Collecting view", exWebErr.Detail.InnerText)
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "Collecting view", If(exWebErr.Detail IsNot Nothing, exWebErr.Detail.InnerText, exWebErr.Message))
                         Finally
                             If Me.aci IsNot Nothing Then
                                 Me.aci.Dispose()
@@ -217,6 +217,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         If String.Equals(viewField.Attributes("Name").Value.Trim(), internalName.Trim(), StringComparison.InvariantCultureIgnoreCase) Then
                                             Dim displayName As String
                                             displayName = fieldElement.Attributes("DisplayName").Value
+                                            rowLookupFieldRef = Nothing
                                             Dim fieldType As String
                                             fieldType = fieldElement.Attributes("Type").Value
                                             Dim isLookup, hasFieldRef As Boolean
@@ -263,6 +264,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Try
                                         Dim internalName As String
                                         internalName = fieldElement.Attributes("Name").Value.Trim()
+                                        schemaLookupFieldRef = Nothing
                                         If String.Equals(viewField.Attributes("Name").Value.Trim(), internalName, StringComparison.InvariantCultureIgnoreCase) Then
                                             Dim fieldType As String
                                             fieldType = fieldElement.Attributes("Type").Value
@@ -403,12 +405,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             End If
                         End If
                         ' Folder comes first, followed by the options from adl.
-                        Me.acm.InnerXml &= "<Folder>" & acy & "</Folder>" & Me.adl
+                        Me.acm.InnerXml &= "<Folder>" & System.Security.SecurityElement.Escape(acy) & "</Folder>" & Me.adl
                         Try
                             ' When Url ends with the site path, that path is cut off before
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
                             ' Url.
-                            If collectState.csj.Url.EndsWith(acz, StringComparison.InvariantCulture) Then
+                            If collectState.csj.Url.EndsWith(acz, StringComparison.InvariantCultureIgnoreCase) Then
                                 Me.adk = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(acz, StringComparison.InvariantCultureIgnoreCase)) & Me.ada
                             Else
                                 Me.adk = collectState.csj.Url & Me.ada
@@ -417,12 +419,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing list url", ex.Message)
                         End Try
                     Catch exWebErr As SoapException
-                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing request Xml", exWebErr.Detail.InnerText)
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing request Xml", If(exWebErr.Detail IsNot Nothing, exWebErr.Detail.InnerText, exWebErr.Message))
                         ' The RemotingException thrown here is caught again by the outer handler.
                         ' A SOAP fault therefore waits about 20 seconds in total and arrives
                         ' wrapped twice.
                         Thread.Sleep(10000)
-                        Throw New RemotingException(exWebErr.Detail.InnerText, exWebErr)
+                        Throw New RemotingException(If(exWebErr.Detail IsNot Nothing, exWebErr.Detail.InnerText, exWebErr.Message), exWebErr)
                     End Try
                     If collectState.csj.CollectResultType = RequestResultType.DataRow Then
                         Me.acu = New DataSet("Metadata")
