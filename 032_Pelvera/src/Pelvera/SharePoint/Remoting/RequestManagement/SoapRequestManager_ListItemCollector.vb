@@ -92,7 +92,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 ' same scope, in the order Paging, Folder, extras.
                                 queryOptionsNode.InnerXml = positionNext
                                 With queryOptionsNode
-                                    .InnerXml = .InnerXml & "<Folder>" & folderUrl & "</Folder>" & extraQueryOptions
+                                    .InnerXml = .InnerXml & "<Folder>" & HttpUtility.HtmlEncode(folderUrl) & "</Folder>" & extraQueryOptions
                                 End With
                                 hasMoreItems = True
                             Else
@@ -246,6 +246,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             ' when only folders are requested.
                                             If collectRequest.CollectFolderOnly AndAlso Not isFolder Then
                                                 collectRequest.OnIgnore(itemResult)
+                                                If requestManager.CancelRequested Then
+                                                    hasMoreItems = False
+                                                    Exit For
+                                                End If
                                                 Continue For
                                             End If
 
