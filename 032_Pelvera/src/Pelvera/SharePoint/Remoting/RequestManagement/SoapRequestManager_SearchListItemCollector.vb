@@ -125,6 +125,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectSearchResult", ex.Message)
+                    Me.searchCompleted.Set()
                 End Try
             End Sub
 
@@ -163,6 +164,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "SendCollectSearchResultRequest", ex.Message)
+                    Me.searchCompleted.Set()
                 End Try
             End Sub
 
@@ -178,6 +180,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "SendCollectSearchResultRequest", ex.Message)
+                    Me.searchCompleted.Set()
                 End Try
             End Sub
 
