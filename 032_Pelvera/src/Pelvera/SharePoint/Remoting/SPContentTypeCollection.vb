@@ -90,6 +90,7 @@ Public NotInheritable Class SPContentTypeCollection
                     End If
                 End If
             End If
+            If Me.ctXml Is Nothing Then Return Nothing
             Return Me.ctXml.ToString
         End Get
     End Property
@@ -238,17 +239,22 @@ Public NotInheritable Class SPContentTypeCollection
                     Finally
                         ' Creation runs in Finally only when the descriptor was fully built, so a
                         ' build failure skips just that type. An exception from the creation call
-                        ' itself reaches the outer handler and stops the remaining types.
+                        ' itself is logged and reported in the result, and the remaining types continue.
                         Dim status As String = String.Empty
                         If createStatus Then
-                            If Me.sitecollectionProperties Then
-                                status = Me.Web.RequestManager.Soap.CreateSiteContentTypeWithoutTargetName(Me.Web.Url, objCT.Name, contentType)
-                            Else
-                                status = Web.RequestManager.Soap.CreateSiteContentTypes(Me.Web.Url, Me.objList.ID.ToString(), objCT.Name, True, contentType)
-                            End If
-                            If Not String.IsNullOrEmpty(status) Then
-                                result.AppendLine(status)
-                            End If
+                            Try
+                                If Me.sitecollectionProperties Then
+                                    status = Me.Web.RequestManager.Soap.CreateSiteContentTypeWithoutTargetName(Me.Web.Url, objCT.Name, contentType)
+                                Else
+                                    status = Web.RequestManager.Soap.CreateSiteContentTypes(Me.Web.Url, Me.objList.ID.ToString(), objCT.Name, True, contentType)
+                                End If
+                                If Not String.IsNullOrEmpty(status) Then
+                                    result.AppendLine(status)
+                                End If
+                            Catch createEx As Exception
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPContentTypeCollection", "AddRange", objCT.Name, createEx.Message)
+                                result.AppendLine(objCT.Name & ": " & createEx.Message)
+                            End Try
                         End If
                     End Try
                 Next
