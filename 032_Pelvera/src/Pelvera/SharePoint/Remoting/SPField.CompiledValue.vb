@@ -73,9 +73,10 @@ Namespace Pelvera.SharePoint.Remoting
                     If Not String.IsNullOrEmpty(value) Then
 
                         ' Only trailing percent signs are removed. Parsing tries the invariant
-                        ' culture first and falls back to the list's own locale.
+                        ' culture without group separators first, then the list's own locale,
+                        ' then the invariant culture with group separators.
                         value = value.Trim().TrimEnd(New Char() {"%"c})
-                        If Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, quantity) Then
+                        If Double.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, quantity) Then
 
                             ' For percentage columns the figure is stored as a fraction: "50%"
                             ' becomes 50 after trimming, then 0.5.
@@ -87,8 +88,9 @@ Namespace Pelvera.SharePoint.Remoting
 
                             ' Try by culture format
                             Dim locale As New System.Globalization.CultureInfo(ParentList.Locale, False)
-                            If Double.TryParse(value, NumberStyles.Any, locale.NumberFormat, quantity) Then
-                                value = quantity.ToString(locale)
+                            If Double.TryParse(value, NumberStyles.Any, locale.NumberFormat, quantity) OrElse Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, quantity) Then
+                                If Me.Percentage Then quantity = quantity / 100
+                                value = quantity.ToString(CultureInfo.InvariantCulture)
                                 compiledValue = value
                             Else
                                 Dim oldvalue As String = value
@@ -284,11 +286,11 @@ Namespace Pelvera.SharePoint.Remoting
                         If lookupID <> "-1" Then
                             value = lookupID
                         Else
-                            value = String.Empty
                             ' Warnings are kept one per line, so a newline is added before
                             ' appending another.
                             If GetCompiledValue <> String.Empty AndAlso Not GetCompiledValue.EndsWith(vbCrLf) Then GetCompiledValue = GetCompiledValue & vbCrLf
                             GetCompiledValue = GetCompiledValue & "[" & DisplayName & "] - Lookup ID not found " & StringFormat.Quotes(value) & vbCrLf
+                            value = String.Empty
                         End If
                         ' compiledValue is only set when resolution changed the text. If the input
                         ' already equals the resolved ID, compiledValue stays empty and only
@@ -469,9 +471,9 @@ Namespace Pelvera.SharePoint.Remoting
                         If geoLocVals.Length = 2 Then
                             Dim geoLati As String = geoLocVals(0), geoLong As String = geoLocVals(1)
                             Dim geoLatiVal As Double = -1, geoLongVal As Double = -1
-                            ' Both parts are parsed with the current thread culture. A failed
+                            ' Both parts are parsed with the invariant culture. A failed
                             ' parse is reported through the same range warning.
-                            Dim latiResult As Boolean = Double.TryParse(geoLati, geoLatiVal), longResult As Boolean = Double.TryParse(geoLong, geoLongVal)
+                            Dim latiResult As Boolean = Double.TryParse(geoLati, NumberStyles.Float, CultureInfo.InvariantCulture, geoLatiVal), longResult As Boolean = Double.TryParse(geoLong, NumberStyles.Float, CultureInfo.InvariantCulture, geoLongVal)
                             If Not latiResult OrElse geoLatiVal > 90 OrElse geoLatiVal < -90 Then
                                 GetCompiledValue = "Latitude value must be between -90 and +90 for a Geolocation field."
                             ElseIf Not longResult OrElse geoLongVal > 180 OrElse geoLongVal < -180 Then
