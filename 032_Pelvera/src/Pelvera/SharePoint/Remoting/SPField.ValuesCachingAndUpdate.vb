@@ -210,7 +210,7 @@ Namespace Pelvera.SharePoint.Remoting
 					Case "TaxonomyFieldType", "TaxonomyFieldTypeMulti"
 
 						If columnValue.Trim().StartsWith(";#") Then
-							columnValue = columnValue.Substring(2)
+							columnValue = columnValue.TrimStart().Substring(2)
 						End If
 
 						If columnValue.Trim().EndsWith(";#") Then
