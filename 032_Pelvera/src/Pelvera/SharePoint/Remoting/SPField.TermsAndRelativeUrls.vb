@@ -84,6 +84,7 @@ Namespace Pelvera.SharePoint.Remoting
                                     relativeUrls.Add(cachedResult)
                                 End If
                             Catch ex As Exception
+                                message = ex.Message & " [" & Me.DisplayName & "] [" & columnValue & "] "
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPField", "GetRelativeUrlColumnValue", ex.Message)
                             End Try
                         Else
@@ -122,7 +123,7 @@ Namespace Pelvera.SharePoint.Remoting
                             Else
                                 ndQueryOptions.InnerXml = "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>" & _
                                                           "<ViewAttributes Scope=""RecursiveAll"" />" & _
-                                                          "<Folder>" & folderPath & "</Folder>"
+                                                          "<Folder>" & HttpUtility.HtmlEncode(folderPath) & "</Folder>"
                             End If
                             lists = New Lists
                             lists.Url = Me.ParentList.ParentWeb.Url & "/_vti_bin/lists.asmx"
@@ -251,11 +252,11 @@ Namespace Pelvera.SharePoint.Remoting
 
                         ndQueryOptions = doc.CreateElement("QueryOptions")
                         Dim sbQueryOptions As StringBuilder = New StringBuilder()
-                        ' columnValueMode is inserted into the XML without encoding.
+                        ' columnValueMode is encoded before it is inserted into the XML.
                         If String.IsNullOrEmpty(columnValueMode) Then
                             sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>")
                         Else
-                            sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>" & "<Folder>" & columnValueMode & "</Folder>")
+                            sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>" & "<Folder>" & HttpUtility.HtmlEncode(columnValueMode) & "</Folder>")
                         End If
                         ' Scope values other than these three add no ViewAttributes, leaving the
                         ' service's default scope.
@@ -373,7 +374,7 @@ Namespace Pelvera.SharePoint.Remoting
                         If String.IsNullOrEmpty(folderPath) Then
                             sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>")
                         Else
-                            sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>" & "<Folder>" & folderPath & "</Folder>")
+                            sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>" & "<Folder>" & HttpUtility.HtmlEncode(folderPath) & "</Folder>")
                         End If
 
                         If scope = SPViewScope.RecursiveAll Then
@@ -487,7 +488,7 @@ Namespace Pelvera.SharePoint.Remoting
                         If String.IsNullOrEmpty(folderPath) Then
                             sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>")
                         Else
-                            sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>" & "<Folder>" & folderPath & "</Folder>")
+                            sbQueryOptions.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>" & "<Folder>" & HttpUtility.HtmlEncode(folderPath) & "</Folder>")
                         End If
 
                         If scope = SPViewScope.RecursiveAll Then
