@@ -339,9 +339,9 @@ Namespace Pelvera.SharePoint.Remoting
             Private Sub EnumerateItems(ByVal relativeURL As String)
                 Try
 
-                    ' Only the first call starts a collection request. _itemUrlCollector is never
-                    ' cleared in this class, so later calls only resume a suspended request or log
-                    ' that caching is done.
+                    ' Only the first call starts a collection request. _itemUrlCollector is cleared
+                    ' only by StartCachingFromScratch after a finished run, so other later calls only
+                    ' resume a suspended request or log that caching is done.
                     If _itemUrlCollector Is Nothing Then
                         ' The list's server-relative URL is passed as the second argument.
                         ' ItemUrlRequest returns it as RelativeUrl, the folder to collect from.
@@ -374,6 +374,9 @@ Namespace Pelvera.SharePoint.Remoting
                     End If
                     If Not Directory.Exists(m_localCahceFolderPath) Then
                         Directory.CreateDirectory(m_localCahceFolderPath)
+                    End If
+                    If Not isCollectionSuspended Then
+                        _itemUrlCollector = Nothing
                     End If
                     StartCaching()
 
@@ -419,7 +422,11 @@ Namespace Pelvera.SharePoint.Remoting
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPField.LocalCacheProvider", "OnCollectListItem", "could not retrieve fieldValue")
                             End Try
                         Else
-                            filedvalue = CStr(itemRequestResult.MetadataTable.Rows(0).Item(m_proxy.m_field.InternalName))
+                            Try
+                                filedvalue = CStr(itemRequestResult.MetadataTable.Rows(0).Item(m_proxy.m_field.InternalName))
+                            Catch ex As Exception
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPField.LocalCacheProvider", "OnCollectListItem", "could not retrieve fieldValue")
+                            End Try
                         End If
 
                         ' A file rolls over once it holds 50000 items. The counter starts at 1, so
