@@ -148,10 +148,9 @@ Partial Public Class SPField
                     Using reader As StringReader = New StringReader(TaxonomySiteCollectionRootFullPath)
                         Dim xPathDoc As New XPathDocument(reader)
                         Dim navigator As XPathNavigator = xPathDoc.CreateNavigator
-                        ' searchText goes into a single-quoted XPath literal as is. Text
-                        ' containing an apostrophe makes the expression fail to compile, which is
-                        ' caught and returns False.
-                        Dim expressionText As String = String.Format("/Container/TermStore/T/LS/TL[fennodex:string-startswith-invariant-ignorecase(@a32,'{0}')]", termPath)
+                        ' searchText is written as an XPath literal that can hold apostrophes
+                        ' and double quotes.
+                        Dim expressionText As String = String.Format("/Container/TermStore/T/LS/TL[fennodex:string-startswith-invariant-ignorecase(@a32,{0})]", ToXPathLiteral(termPath))
                         Dim xPathContext As New XPathXsltContext
                         xPathContext.AddNamespace("fennodex", "urn:schemas-pelvera-com:xslt")
                         Dim xPathExpr As XPathExpression = navigator.Compile(expressionText)
