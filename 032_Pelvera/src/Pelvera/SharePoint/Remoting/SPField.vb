@@ -130,19 +130,18 @@ Partial Public Class SPField
     Public Function GetUpdateSchema(ByVal source As SPField, ByVal copy As RemoteObjectCopyType) As Schema.FieldCreateSchema Implements ICopyable(Of SPField, Schema.FieldCreateSchema, Schema.FieldCreateSchema).GetUpdateSchema
         Dim updateSchema As Schema.FieldUpdateSchema = New Schema.FieldUpdateSchema()
         updateSchema.Name = source.InternalName
-        Dim createSchema As Schema.FieldCreateSchema
         If copy = RemoteObjectCopyType.Equivalent Then
             updateSchema.DisplayName = source.DisplayName
             updateSchema.Description = source.Description
             updateSchema.Group = source.Group
             updateSchema.Type = source.Type
             updateSchema.FromBaseType = source.FromBaseType
-            updateSchema.Choices.AddRange(source.Choices)
+            updateSchema.Choices.AddRange(source.Choices.Cast(Of String)())
 
         ElseIf copy = RemoteObjectCopyType.DataLossSafe Then
             updateSchema = CType(GetUpdateSchema(Me, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectCopyType.Equivalent), Schema.FieldUpdateSchema)
         End If
-        Return createSchema
+        Return updateSchema
 
     End Function
     Public ReadOnly Property Title() As String
@@ -294,8 +293,8 @@ Partial Public Class SPField
 
         Set(ByVal value As Boolean)
             ' The new value is written into the XML node before Update is called. If Update
-            ' returns False, the attribute text is put back. m_Required is not changed here, so
-            ' the getter keeps returning the value read when the field was built.
+            ' returns False, the attribute text is put back. When it succeeds, Update reloads the
+            ' field from the node, so m_Required takes the new value.
             Try
                 Dim previousValue As String
                 ' If the node has no Required attribute, the indexer returns Nothing and this
