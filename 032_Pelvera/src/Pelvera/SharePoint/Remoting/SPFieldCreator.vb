@@ -290,6 +290,7 @@ Public Class SPFieldCreator
 
                         ' Each Method element is tied to the target list's default view URL.
                         newListItem.@AddToView = Me.m_targetList.DefaultViewUrl
+                        methodFieldValueList.Add(newListItem)
                     End If
                     newrecordCount = newrecordCount + 1
                 Next
@@ -682,8 +683,10 @@ Public Class SPFieldCreator
         If Object.Equals(status, True) Then
 
             siteColumnSchema = Me.CreateSiteFieldSchema(fieldSchemaAttributes)
-            Me.m_fieldCollectionSchema.Add(siteColumnSchema)
-            success = True
+            If siteColumnSchema IsNot Nothing Then
+                Me.m_fieldCollectionSchema.Add(siteColumnSchema)
+                success = True
+            End If
             Return success
         Else
             Return success
@@ -797,7 +800,7 @@ Public Class SPFieldCreator
                         If (lookupColumn.Count() > 0) Then
                             status = True
                         Else
-                            If String.Equals(destinationList, sourceLookupListName, StringComparison.InvariantCultureIgnoreCase) Then
+                            If String.Equals(destinationList, Me.m_sourceList.Name, StringComparison.InvariantCultureIgnoreCase) Then
                                 status = True
                             Else
                                 errorMessage = "Lookup list [" & targetLookupListTitle & "] found in the target site. Unable to find the show field [" & sourceLookupShowField & "] in the target list."
@@ -1068,8 +1071,10 @@ Public Class SPFieldCreator
         If Object.Equals(status, True) Then
 
             columnSchema = Me.CreateFieldSchema(fieldSchemaAttributes)
-            Me.m_fieldCollectionSchema.Add(columnSchema)
-            success = True
+            If columnSchema IsNot Nothing Then
+                Me.m_fieldCollectionSchema.Add(columnSchema)
+                success = True
+            End If
             Return success
         Else
             Return success
@@ -1283,9 +1288,9 @@ Public Class SPFieldCreator
         Dim is_exist As Boolean = False
         Dim fields As IEnumerable(Of SPField)
         If (Me.m_targetWeb.Fields.Count > 0) Then
-            ' Existence is tested against DisplayName with a case-sensitive ordinal comparison. An
-            ' empty field collection gives False.
-            fields = Me.m_targetWeb.Fields.Cast(Of Object).Select(Function(field) CType(field, SPField)).Where(Function(field As SPField) String.Equals(fieldName, field.DisplayName)).Select(Function(field As SPField) field)
+            ' Existence is tested against InternalName and DisplayName with a case-sensitive
+            ' ordinal comparison. An empty field collection gives False.
+            fields = Me.m_targetWeb.Fields.Cast(Of Object).Select(Function(field) CType(field, SPField)).Where(Function(field As SPField) String.Equals(fieldName, field.InternalName) OrElse String.Equals(fieldName, field.DisplayName)).Select(Function(field As SPField) field)
             If (fields.Count > 0) Then
                 is_exist = True
             End If
