@@ -703,12 +703,12 @@ Partial Public Class SPFile
     End Function
 
     Public Function OverwriteCheckIn(ByVal comments As String) As Boolean
-        ' On 2010 and later this performs a minor check-in through CSOM. The overwrite type is
-        ' sent only on the SOAP path.
+        ' On 2010 and later this performs an overwrite check-in through CSOM. Earlier families
+        ' send the overwrite type over SOAP.
         If ParentWeb.Version.Family <= SPVersionFamily.SharePoint2007 Then
             Return ParentWeb.RequestManager.Soap.CheckIn(ParentWeb.Url, ConvertToServerRelativeURL(Url), comments, RequestManagement.CheckInType.OverwriteCheckin)
         Else
-            Return ParentWeb.RequestManager.CSOM.CheckIn(Me.ParentWeb, Me.Url, comments, Microsoft.SharePoint.Client.CheckinType.MinorCheckIn)
+            Return ParentWeb.RequestManager.CSOM.CheckIn(Me.ParentWeb, Me.Url, comments, Microsoft.SharePoint.Client.CheckinType.OverwriteCheckIn)
         End If
     End Function
 
@@ -839,10 +839,16 @@ Partial Public Class SPFile
             End If
             ' Rename always goes through SOAP, whatever the version family.
             result = Me.RequestManager.Soap.RenameFileFolderItem(ParentWeb.Url, newName, Me.ID.ToString, Me.ContainingList.ID.ToString)
-            If checkedOut Then Me.RequestManager.Soap.CheckIn(ParentWeb.Url, Me.AbsoluteUrl, "", RequestManagement.CheckInType.OverwriteCheckin)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFile", "Rename-Soap", ex.Message)
             result = False
+        Finally
+            Try
+                If checkedOut Then Me.RequestManager.Soap.CheckIn(ParentWeb.Url, Me.AbsoluteUrl, "", RequestManagement.CheckInType.OverwriteCheckin)
+            Catch ex As Exception
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFile", "Rename-Soap", ex.Message)
+                result = False
+            End Try
         End Try
 
         Return result
@@ -1103,6 +1109,9 @@ Partial Public Class SPFile
                 flgSuccess = True
                 strErrorText = "Unable to perform the client request as there is no metadata values specified in the request."
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFile", "UpdateMetadata", "Loading new item", strErrorText)
+            End If
+            If Not flgSuccess Then
+                Throw New RemotingException(strErrorText)
             End If
         Else
             ' The CSOM update receives the date kinds from SetDateTimeList, the stored check-in
@@ -1482,7 +1491,7 @@ Partial Public Class SPFile
 
             'bug :5958 end
             If Not referencedMappedList Is Nothing Then
-                If Not propertiesNodeList Is Nothing Then
+                If Not propertiesNodeList Is Nothing AndAlso (propertiesNodeList.Count > 0) Then
                     ' GUIDs are written in upper case; ListId gets braces. The view becomes the
                     ' mapped list's default view, whatever view the source part used.
                     SPUtility.SetAttributeValueV3webparts(propertiesNodeList, "ListName", referencedMappedList.ID.ToString.ToUpper)
@@ -2154,10 +2163,10 @@ Partial Public Class SPFile
             strMessage = strMessage + ex.Message
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFile", "CreateWebPart-4", ex.Message + sourceFile.AbsoluteUrl)
         Finally
-            ' Both service proxies are disposed on every exit. Zones are dropped so the next call
-            ' loads them again for its source file.
-            webPartService.Dispose()
-            cloneWebPartService.Dispose()
+            ' Each service proxy that was created is disposed on every exit. Zones are dropped so
+            ' the next call loads them again for its source file.
+            If webPartService IsNot Nothing Then webPartService.Dispose()
+            If cloneWebPartService IsNot Nothing Then cloneWebPartService.Dispose()
             m_WebPartZones = Nothing
         End Try
         Return strMessage
