@@ -21,7 +21,7 @@ Namespace Pelvera.SharePoint.Remoting
 
         'Summary: Add the specified file to this file collection.
         Friend Function Add(file As SPFile) As Integer
-            MyBase.InnerList.Add(file)
+            Return MyBase.InnerList.Add(file)
         End Function
     End Class
 End Namespace
