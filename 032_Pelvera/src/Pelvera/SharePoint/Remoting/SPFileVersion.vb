@@ -137,7 +137,7 @@ Namespace Pelvera.SharePoint.Remoting
             Get
                 ' A size of 0 falls back to the property table. A nonzero value is kept, so the
                 ' table is read only until then.
-                If m_size = 0 AndAlso m_properties.ContainsKey("File_x0020_Size") Then
+                If m_size = 0 AndAlso m_properties IsNot Nothing AndAlso m_properties.ContainsKey("File_x0020_Size") Then
                     m_size = CInt(m_properties("File_x0020_Size"))
                 End If
                 Return m_size
