@@ -307,16 +307,15 @@ Namespace Pelvera.SharePoint.Remoting
                             End If
                         Next
                     End If
-                    ' If the source key is absent too, the indexer returns Nothing and ToString
-                    ' throws. The outer Catch then ends the loop, so this and all later versions
-                    ' keep their old Properties.
-                    If Not dic.ContainsKey("LinkFilename") Then dic.Add("LinkFilename", dic("FileLeafRef").ToString)
+                    ' Each fallback is added only when its source value is present; otherwise the
+                    ' key stays missing for this version.
+                    If Not dic.ContainsKey("LinkFilename") AndAlso dic("FileLeafRef") IsNot Nothing Then dic.Add("LinkFilename", dic("FileLeafRef").ToString)
 
-                    If Not dic.ContainsKey("vti_modifiedby") Then dic.Add("vti_modifiedby", dic("Editor").ToString)
+                    If Not dic.ContainsKey("vti_modifiedby") AndAlso dic("Editor") IsNot Nothing Then dic.Add("vti_modifiedby", dic("Editor").ToString)
 
-                    If Not dic.ContainsKey("vti_author") Then dic.Add("vti_author", dic("Author").ToString)
+                    If Not dic.ContainsKey("vti_author") AndAlso dic("Author") IsNot Nothing Then dic.Add("vti_author", dic("Author").ToString)
 
-                    If Not dic.ContainsKey("vti_sourcecontrolversion") Then dic.Add("vti_sourcecontrolversion", dic("_UIVersionString").ToString)
+                    If Not dic.ContainsKey("vti_sourcecontrolversion") AndAlso dic("_UIVersionString") IsNot Nothing Then dic.Add("vti_sourcecontrolversion", dic("_UIVersionString").ToString)
                     ' The content type name is added only when the id resolves in the list and no
                     ' ContentType value exists yet.
                     If dic.ContainsKey("ContentTypeId") Then
