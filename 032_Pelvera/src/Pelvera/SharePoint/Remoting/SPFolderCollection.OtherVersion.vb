@@ -17,7 +17,7 @@ Namespace Pelvera.SharePoint.Remoting
 	End Property
 
 	Friend Function Add(ByVal value As SPFolder) As Integer
-		Me.InnerList.Add(value)
+		Return Me.InnerList.Add(value)
 	End Function
 	End Class
 
