@@ -83,8 +83,7 @@ Namespace Pelvera.SharePoint.Remoting
             Dim soap As SoapRequestManager = Nothing
             Dim webUrl As String = String.Empty
             descriptor = Nothing
-            ' A Nothing user is ignored. A failed request is only logged, so the caller is never
-            ' told.
+            ' A Nothing user is ignored. A failed request is logged and passed on to the caller.
             If Not user Is Nothing Then
                 Try
                     soap = Web.RequestManager.Soap
@@ -94,6 +93,7 @@ Namespace Pelvera.SharePoint.Remoting
                     soap.AddUserCollection(webUrl, Name, SoapRequestManager.DefinitionType.SharePointGroup, descriptor)
                 Catch requestException As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPGroup", "AddUser", requestException.Message)
+                    Throw
                 End Try
             End If
         End Sub
@@ -127,6 +127,7 @@ Namespace Pelvera.SharePoint.Remoting
                     soap.AddUserCollection(webUrl, Name, SoapRequestManager.DefinitionType.SharePointGroup, descriptor)
                 Catch requestException As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPGroup", "AddUser", requestException.Message)
+                    Throw
                 End Try
             End If
         End Sub
