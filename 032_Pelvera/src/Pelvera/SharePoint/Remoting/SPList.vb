@@ -783,12 +783,15 @@ Partial Public Class SPList
                 Dim relativeUrl As String = Me.m_serverRelativeUrl
                 ' OriginalServerRelativeUrl keeps the list folder itself, for example
                 ' "/sites/a/Shared Documents". m_serverRelativeUrl then drops one more segment and
-                ' becomes "/sites/a". A library at the server root, "/Shared
-                ' Documents/Forms/AllItems.aspx", leaves an empty string, which is then set to
-                ' "/".
+                ' becomes "/sites/a"; "/sites/a/Lists/Tasks" drops the Lists segment too. A library
+                ' at the server root, "/Shared Documents/Forms/AllItems.aspx", leaves an empty
+                ' string, which is then set to "/".
                 Me.m_originalServerRelativeUrl = relativeUrl
                 If Not String.IsNullOrEmpty(Me.m_serverRelativeUrl) Then
                     Me.m_serverRelativeUrl = Me.m_serverRelativeUrl.Substring(0, Me.m_serverRelativeUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
+                    If Me.m_serverRelativeUrl.EndsWith("/Lists", StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(Me.m_serverRelativeUrl, Me.m_webFullUrl, StringComparison.InvariantCultureIgnoreCase) Then
+                        Me.m_serverRelativeUrl = Me.m_serverRelativeUrl.Substring(0, Me.m_serverRelativeUrl.LastIndexOf("/", StringComparison.InvariantCultureIgnoreCase)).Trim()
+                    End If
                 End If
                 If String.IsNullOrEmpty(Me.m_serverRelativeUrl) Then
                     Me.m_serverRelativeUrl = "/"
@@ -1009,7 +1012,7 @@ Partial Public Class SPList
         Dim webwebpartname As String = String.Empty
         Dim canCreateWebPart As Boolean = True
         FailedWebparts = New List(Of WebpartDetails)
-        Dim zoneCollection As New List(Of WebPartZoneDetails)
+        Dim zoneCollection As List(Of WebPartZoneDetails) = Nothing
         Try
 
             ' The source service reads the parts with the source web's credentials. The
@@ -1033,7 +1036,8 @@ Partial Public Class SPList
                 If p_webPart.NamespaceURI.Equals("http://schemas.microsoft.com/WebPart/v3", StringComparison.InvariantCultureIgnoreCase) Or p_webPart.NamespaceURI.Equals("http://microsoft.com/sharepoint/webpartpages", StringComparison.InvariantCultureIgnoreCase) Then
                     If zoneCollection Is Nothing Then
                         zoneCollection = PfsbjZ(sourceWeb, sourceFileUrl)
-                    Else
+                    End If
+                    If zoneCollection IsNot Nothing Then
                         Dim webPartTitle = From c As WebPartZoneDetails In zoneCollection Where String.Equals(c.WebPartID.ToString(), webPartID, StringComparison.InvariantCultureIgnoreCase) Select c.Title
                         If webPartTitle IsNot Nothing AndAlso webPartTitle.Count > 0 Then
                             webwebpartname = webPartTitle.First
@@ -1139,7 +1143,7 @@ Partial Public Class SPList
                     Else
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPList", "Create web part", "Can create", "false")
                         Dim faildwebpartdetails As New WebpartDetails
-                        faildwebpartdetails.Title = Title
+                        faildwebpartdetails.Title = webwebpartname
                         If Not zoneCollection Is Nothing Then
                             For Each zone As WebPartZoneDetails In zoneCollection
                                 If String.Equals(zone.WebPartID.ToString(), webPartID) Then
@@ -1152,18 +1156,18 @@ Partial Public Class SPList
                         faildwebpartdetails.Xml = x.OuterXml
 
                         FailedWebparts.Add(faildwebpartdetails)
-                        errorMessage += "[" & webwebpartname & "]" & " Webpart could not be created\n"
+                        errorMessage += "[" & webwebpartname & "]" & " Webpart could not be created" & vbNewLine
                         ' The flag is reset so that the next web part in the loop gets its own
                         ' decision.
                         canCreateWebPart = True
                     End If
 
                 Catch soapex As System.Web.Services.Protocols.SoapException
-                    errorMessage += soapex.Detail.InnerText & "\n"
+                    errorMessage += soapex.Detail.InnerText & vbNewLine
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("Splist", "CreateWebPart-e4", soapex.Detail.InnerText, webwebpartname, x.OuterXml)
 
                     Dim faildwebpartdetails As New WebpartDetails
-                    faildwebpartdetails.Title = Title
+                    faildwebpartdetails.Title = webwebpartname
                     If Not zoneCollection Is Nothing Then
                         For Each zone As WebPartZoneDetails In zoneCollection
                             If String.Equals(zone.WebPartID.ToString(), webPartID) Then
@@ -1178,7 +1182,7 @@ Partial Public Class SPList
                     FailedWebparts.Add(faildwebpartdetails)
                     Exit Try
                 Catch ex As Exception
-                    errorMessage += ex.Message + "\n"
+                    errorMessage += ex.Message + vbNewLine
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPlist", "CreateWebPart-e3", ex.Message, webwebpartname, x.OuterXml)
                 Finally
                     ' Cleared for every part, so a list mapping found for one part never carries
@@ -1227,7 +1231,10 @@ Partial Public Class SPList
         m_enableModeration = SPUtility.ConvertToBoolean(properties.EnableModeration, m_enableModeration)
         m_allowMultiResponses = SPUtility.ConvertToBoolean(properties.AllowMultiResponses, m_allowMultiResponses)
         m_requireCheckOut = SPUtility.ConvertToBoolean(properties.RequireCheckout, m_requireCheckOut)
-        m_version = SPUtility.ConvertToBoolean(properties.Version, m_version)
+        Dim parsedVersion As Integer
+        If Integer.TryParse(System.Convert.ToString(properties.Version), parsedVersion) Then
+            m_version = parsedVersion
+        End If
     End Sub
     Public ReadOnly Property Root() As SPFolder
         Get
