@@ -756,7 +756,7 @@ Namespace Pelvera.SharePoint.Remoting
                     End Try
                 End If
 
-                Return CBool(Me._hasAttachments)
+                Return Me._hasAttachments = TriState.True
             End Get
         End Property
 
@@ -810,6 +810,7 @@ Namespace Pelvera.SharePoint.Remoting
                 If response.FirstChild("ErrorText") Is Nothing Then
                     ' reset status to force the get property methods pull the update values from the source site.
                     Me._status = RequestManagement.RemoteObjectStatus.NotVerified
+                    Me._listItemPropertiesLoaded = False
                     Me._exists = False
                     Return True
                 Else
@@ -1469,6 +1470,7 @@ check_loop:
                 Return Me.ParentWeb.RequestManager.CSOM.TurnOffVersioning(Me.ParentWeb, Me.ContainingList)
             Else
                 '"UpdateMetaDataProperty not implemented for older version of SharePoint."
+                Return True
             End If
 
         End Function
@@ -2485,9 +2487,9 @@ check_loop:
         End Sub
 
         ''' <summary>
-        ''' The status is marked Verified before the query, so a failed check is not repeated until
-        ''' ResetStatus. Any exception counts as a missing item and clears the file size, including
-        ''' a connection failure.
+        ''' The status is marked Verified before the query, so a completed check is not repeated until
+        ''' ResetStatus. A server error counts as a missing item and clears the file size. Any other
+        ''' exception leaves the status unverified and is passed on to the caller.
         ''' </summary>
         Public Sub VerifyStatusCSOM()
             ' Remote Site...2010 Site.
@@ -2512,9 +2514,13 @@ check_loop:
                     context.ExecuteQuery()
                     Me._exists = True
 
-                Catch ex As Exception
+                Catch ex As Microsoft.SharePoint.Client.ServerException
                     Me._exists = False
                     Me._fileSize = ""
+
+                Catch ex As Exception
+                    Me._status = RequestManagement.RemoteObjectStatus.NotVerified
+                    Throw
 
                 Finally
                     If Not context Is Nothing Then
