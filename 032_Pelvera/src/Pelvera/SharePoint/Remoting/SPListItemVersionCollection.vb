@@ -222,7 +222,7 @@ Public Class SPListItemVersionCollection
                                                                  Try
                                                                      'We skip the Modified and Version fields because it would have already been retrieved 
                                                                      'with the _vti_history ListItemVersion Query
-                                                                     If Not (field.InternalName = "Modified") Or Not (field.InternalName = "Version") Then
+                                                                     If Not (field.InternalName = "Modified") AndAlso Not (field.InternalName = "Version") Then
                                                                          result = requestManager.GetListItemVersionsXmlResult(webUrl, listGuid, CInt(listitemID), field.InternalName)
                                                                      End If
                                                                  Catch ex As RemotingException
