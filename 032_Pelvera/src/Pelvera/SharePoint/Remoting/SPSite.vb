@@ -116,10 +116,11 @@ Public Class SPSite
         Dim topWebUrl As String = Nothing
 
         Try
-            ' A failure here is logged and not rethrown, so the template lookup still runs.
+            ' A failure here is logged and rethrown, so the template lookup does not run.
             topWebUrl = GetTopSiteUrl(webUrl, manager)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPSite", "InPortalSite-exception", ex.Message, topWebUrl, webUrl)
+            Throw (New RemotingException("IsPortalServer failed", ex))
         End Try
 
         Try
