@@ -88,9 +88,9 @@ Public Class SPUtility
         value = defaultValue
         If fieldNode.HasAttribute(attributeName) Then
             text = fieldNode.Attributes(attributeName).Value
-            ' Parsed with the current culture's number format. A failed parse restores
+            ' Parsed with the invariant culture's number format. A failed parse restores
             ' defaultValue, because TryParse overwrites value with 0.
-            If Not Double.TryParse(text, value) Then value = defaultValue
+            If Not Double.TryParse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, value) Then value = defaultValue
         End If
         Return value
     End Function
@@ -156,7 +156,7 @@ Public Class SPUtility
             Dim content As Byte()
             offset = 0
             ' The buffer is sized from Length, so the stream must support Length and Seek.
-            content = New Byte(CInt(inputStream.Length)) {}
+            content = New Byte(CInt(inputStream.Length) - 1) {}
             chunk = New Byte(1023) {}
             ' Rewinds to the start, so a stream that was already partly read is still copied from
             ' its first byte.
@@ -164,8 +164,8 @@ Public Class SPUtility
             bytesRead = inputStream.Read(chunk, 0, 1024)
             While bytesRead > 0
                 Buffer.BlockCopy(chunk, 0, content, offset, bytesRead)
+                offset += bytesRead
                 bytesRead = inputStream.Read(chunk, 0, 1024)
-                offset += 1024
             End While
             Return content
         End Using
