@@ -920,6 +920,7 @@ Namespace Pelvera.SharePoint.Remoting
                 Dim viewD As ViewDescriptor = Nothing
                 Try
                     For Each sView As SPView In views
+                        value = True
                         Try
                             ' A fresh descriptor per view stops fields from one view leaking into
                             ' the next.
@@ -932,6 +933,8 @@ Namespace Pelvera.SharePoint.Remoting
                             viewD.RowLimit.Paged = sView.Paged
                             viewD.MakeViewDefault = sView.IsDefaultView
                             viewD.Type = sView.Type
+                            viewD.Query = sView.Query.Query
+                            viewD.Aggregations = sView.AggregationData
                         Catch ex As Exception
                             value = False
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPViewCollection", "AddRange", ex.Message)
