@@ -48,9 +48,12 @@ Namespace Pelvera.SharePoint.Remoting
 			Try
 				' Resolve domain context
 				Dim ctx As New DirectoryServices.ActiveDirectory.DirectoryContext(DirectoryServices.ActiveDirectory.DirectoryContextType.Domain, serverName, credential.UserName, credential.Password)
-				Dim domain As System.DirectoryServices.ActiveDirectory.Domain = DirectoryServices.ActiveDirectory.Domain.GetDomain(ctx)
-				' Obtain domain server name 
-				serverDomain = domain.DomainControllers(0).Name
+				Using domain As System.DirectoryServices.ActiveDirectory.Domain = DirectoryServices.ActiveDirectory.Domain.GetDomain(ctx)
+					' Obtain domain server name 
+					Using dc As DirectoryServices.ActiveDirectory.DomainController = domain.DomainControllers(0)
+						serverDomain = dc.Name
+					End Using
+				End Using
 				' Resolve principal object
 				If (String.IsNullOrEmpty(userAlias) = True) Then
 
@@ -72,14 +75,16 @@ Namespace Pelvera.SharePoint.Remoting
 							userPrincipal = New DirectoryServices.AccountManagement.UserPrincipal(pc)
 							userPrincipal.EmailAddress = userName
 
-							Dim ps As New DirectoryServices.AccountManagement.PrincipalSearcher(userPrincipal)
-							Dim result As DirectoryServices.AccountManagement.PrincipalSearchResult(Of DirectoryServices.AccountManagement.Principal) = ps.FindAll()
+							Using ps As New DirectoryServices.AccountManagement.PrincipalSearcher(userPrincipal)
+								Using result As DirectoryServices.AccountManagement.PrincipalSearchResult(Of DirectoryServices.AccountManagement.Principal) = ps.FindAll()
 
-							' Exactly one match counts as valid. No match or several matches fall
-							' through to Invalid.
-							If (result.Count() = 1) Then
-								Return UserStatus.Valid
-							End If
+									' Exactly one match counts as valid. No match or several matches fall
+									' through to Invalid.
+									If (result.Count() = 1) Then
+										Return UserStatus.Valid
+									End If
+								End Using
+							End Using
 						Else
 							' Return status
 							Return UserStatus.Valid
@@ -170,7 +175,7 @@ Namespace Pelvera.SharePoint.Remoting
 
 				principalId = -1
 				' The server's own error text is in the SOAP fault detail, not in Message.
-				ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "ResolvePrincipal", ex.Detail.InnerText)
+				ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "ResolvePrincipal", If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
 
 			Catch ex As Exception
 
