@@ -125,6 +125,7 @@ Partial Public Class SPWeb
         Else
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "CreateFailedWebparts", "Retry Webparts Failed", PartDetails)
         End If
+        wService.Dispose()
     End Function
 
 #Region "#Public Methods"
@@ -173,7 +174,7 @@ Partial Public Class SPWeb
             ' FailedWebparts is replaced before any remote call, so callers get an empty list
             ' rather than Nothing even when the whole migration fails.
             FailedWebparts = New List(Of WebpartDetails)
-            Dim zoneDetailsList As List(Of WebPartZoneDetails) = New List(Of WebPartZoneDetails)
+            Dim zoneDetailsList As List(Of WebPartZoneDetails) = Nothing
             Try
                 sourcewebservices = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService
                 sourcewebservices.Url = HttpRequestManager.GetManagementUrl(sourceweb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
@@ -203,7 +204,8 @@ Partial Public Class SPWeb
                         If webpartnode.NamespaceURI.Equals("http://schemas.microsoft.com/WebPart/v3", StringComparison.InvariantCultureIgnoreCase) Or webpartnode.NamespaceURI.Equals("http://microsoft.com/sharepoint/webpartpages", StringComparison.InvariantCultureIgnoreCase) Then
                             If zoneDetailsList Is Nothing Then
                                 zoneDetailsList = GetWebPartZoneDetails(sourceweb, sourceFileUrl)
-                            Else
+                            End If
+                            If zoneDetailsList IsNot Nothing Then
                                 Dim zoneIds As IEnumerable(Of String) = zoneDetailsList.Where(Function(s) s.WebPartID.ToString().Contains(webpartId)).[Select](Function(s) s.ZoneID)
                                 If Not zoneIds Is Nothing AndAlso zoneIds.Count > 0 Then
                                     webpartname = zoneIds.First()
@@ -407,7 +409,7 @@ Partial Public Class SPWeb
                 For Each node As XmlNode In doc.ChildNodes
                     Try
                         Dim webpartId As String = node.Attributes("ID").Value
-                        Dim webpartTitle As String = node.Attributes("Title").InnerText
+                        Dim webpartTitle As String = If(node.Attributes("Title") IsNot Nothing, node.Attributes("Title").InnerText, If(node("Title") IsNot Nothing, node("Title").InnerText, String.Empty))
                         ws.DeleteWebPart(pageUrl, New Guid(webpartId), WebPartPagesManagement.Storage.Shared)
                     Catch ex As Exception
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "DeleteAllWebPartsInPage-SOAP -inner", ex.Message, pageUrl)
