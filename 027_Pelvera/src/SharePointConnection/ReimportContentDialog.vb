@@ -72,11 +72,11 @@ Friend Class ReimportContentDialog
                             isChecked = CStr(IIf(row(ItemImportCheckedColumnName) Is DBNull.Value, True, (row(ItemImportCheckedColumnName))))
                             itemId = CStr(row(ImportIdColumnName))
                             docmark = CStr(IIf(row(ItemImportCheckDocmarkColumnName) Is DBNull.Value, "", row(ItemImportCheckDocmarkColumnName)))
-                            BindNewRowToGridView(ReimportContentGridView, New Object() {dataSourceId, isChecked, itemId, "", docmark})
+                            BindNewRowToGridView(ReimportContentGridView, New Object() {dataSourceId, itemId, isChecked, "", docmark})
                         Else
                             ' A DBNull in any of these fields makes CStr throw. The inner Catch
-                            ' then drops the row without counting it, and the cancel check for
-                            ' that row is skipped.
+                            ' then logs and drops the row without counting it, and the cancel
+                            ' check for that row is skipped.
                             dataSourceId = CStr(row(ItemImportIdColumnName))
                             itemId = CStr(row(ItemIdColumnName))
                             isChecked = CStr(row(ItemImportCheckedColumnName))
@@ -92,7 +92,7 @@ Friend Class ReimportContentDialog
                             ' no icon and "2048" does. Text that does not parse throws and the row
                             ' is dropped.
                             imageIn = Double.Parse(fileSize) > 0
-                            BindNewRowToGridView(ReimportContentGridView, New Object() {dataSourceId, itemId, isChecked, IIf(imageIn, m_fileStatusIcon, Nothing), itemToken, docmark, fileName, fileSize, itemStatus, extension, itemStatusIcon, modifiedBy})
+                            BindNewRowToGridView(ReimportContentGridView, New Object() {dataSourceId, itemId, isChecked, IIf(imageIn, m_fileStatusIcon, Nothing), docmark, itemToken, fileName, fileSize, itemStatus, extension, itemStatusIcon, modifiedBy})
                         End If
                         count = count + 1
                         ' VB "/" divides as floating point and CInt rounds to the nearest even
@@ -102,6 +102,7 @@ Friend Class ReimportContentDialog
                         ' so far stay in the grid.
                         If m_IsCancelled Then Exit For
                     Catch ex As Exception
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(TITLE, Creating_Table_Reimport_Content, ex.Message)
                     End Try
                 Next
             Else
@@ -130,17 +131,21 @@ Friend Class ReimportContentDialog
 
     ''' <summary>
     ''' Every row is sent, ticked or not, so unticked items are updated too. The first row that
-    ''' fails stops the loop, and later rows are not updated.
+    ''' fails stops the loop, and later rows are not updated: the failure is logged and shown, and
+    ''' False is returned so that OK keeps the dialog open.
     ''' </summary>
-    Private Sub UpdateFlagCheckedConfirmation()
+    Private Function UpdateFlagCheckedConfirmation() As Boolean
         Try
             For Each row As DataGridViewRow In ReimportContentGridView.Rows
                 CurrentModel.GetReimportManager().UpdateReimportContentItemConfirmation(Boolean.Parse(row.Cells(ItemImportCheckedColumnName).Value.ToString), row.Cells(ItemIdColumnName).Value.ToString, row.Cells(ItemImportTokenNameColumnName).Value.ToString, row.Cells(ItemDataRowColumnName).Value.ToString)
             Next
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(TITLE, Updating_Item_Import_Checked, ex.Message)
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Returns True as soon as one ticked row is found. A parse failure is logged and returns
@@ -371,11 +376,12 @@ Friend Class ReimportContentDialog
 #End Region
 
     ''' <summary>
-    ''' At least one row must be ticked. The flags are written before the dialog closes with OK.
+    ''' At least one row must be ticked. The flags are written before the dialog closes with OK; if
+    ''' writing them fails, the dialog stays open.
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK_Button.Click
         If CountSelectedItems() Then
-            UpdateFlagCheckedConfirmation()
+            If Not UpdateFlagCheckedConfirmation() Then Return
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         Else
