@@ -121,17 +121,17 @@ Public Class AccountPickerForm
     End Sub
 
     Public Sub LoadAccounts(ByVal credential As System.Net.NetworkCredential, ByVal DCName As String)
+        Dim dPprinContext As PrincipalContext = Nothing
+        Dim UserPrin As UserPrincipal = Nothing
+        Dim GrupPrin As GroupPrincipal = Nothing
+        Dim findallUser As PrincipalSearcher = Nothing
+        Dim GrupPrinResult As PrincipalSearchResult(Of Principal) = Nothing
+        Dim UserPrinResult As PrincipalSearchResult(Of Principal) = Nothing
+        Dim findallgroup As PrincipalSearcher = Nothing
 
         Try
             Dim aclReader As ApplicationHost.AclReader = New ApplicationHost.AclReader()
-            Dim dPprinContext As PrincipalContext = Nothing
-            Dim UserPrin As UserPrincipal
-            Dim GrupPrin As GroupPrincipal
             Dim DomanuserName As String = ""
-            Dim findallUser As PrincipalSearcher
-            Dim GrupPrinResult As PrincipalSearchResult(Of Principal)
-            Dim UserPrinResult As PrincipalSearchResult(Of Principal)
-            Dim findallgroup As PrincipalSearcher
 
             If credential Is Nothing Then
                 ' Without a user name and password, the context binds with the identity the
@@ -172,6 +172,14 @@ Public Class AccountPickerForm
             ' None keeps the dialog open after an error, and accounts added before the error
             ' remain in Accounts.
             Me.DialogResult = Windows.Forms.DialogResult.None
+        Finally
+            If GrupPrinResult IsNot Nothing Then GrupPrinResult.Dispose()
+            If UserPrinResult IsNot Nothing Then UserPrinResult.Dispose()
+            If findallgroup IsNot Nothing Then findallgroup.Dispose()
+            If findallUser IsNot Nothing Then findallUser.Dispose()
+            If GrupPrin IsNot Nothing Then GrupPrin.Dispose()
+            If UserPrin IsNot Nothing Then UserPrin.Dispose()
+            If dPprinContext IsNot Nothing Then dPprinContext.Dispose()
         End Try
 
     End Sub
