@@ -110,8 +110,8 @@ Friend Class SelectItemsToReimportDialog
             If processCount > 0 Then
                 For Each dr As DataRow In table.Rows
 
-                    ' An exception in one row is swallowed, so that row is left out and the
-                    ' progress counter does not advance for it.
+                    ' An exception in one row is logged, that row is left out and the progress
+                    ' counter does not advance for it.
                     Try
 
                         If _taskType = TaskTypeExport OrElse _taskType = TaskTypePromote Then
@@ -131,7 +131,7 @@ Friend Class SelectItemsToReimportDialog
 
                             errorDescrip = CStr(IIf(dr.Item(ColumnErrorOccurred) Is DBNull.Value, "", dr.Item(ColumnErrorOccurred)))
 
-                            AddRow(ReimportContentGridView, New Object() {sNum, chkColumn, activityDescrip, "", errorDescrip}, ActivityAddedBackColor)
+                            AddRow(ReimportContentGridView, New Object() {sNum, activityDescrip, chkColumn, "", errorDescrip}, ActivityAddedBackColor)
                         Else
 
                             sNum = CStr(dr.Item(ColumnSerialNumber))
@@ -168,6 +168,7 @@ Friend Class SelectItemsToReimportDialog
                         End If
 
                     Catch ex As Exception
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(MeName, _MethodName, ex.Message)
                     End Try
                 Next
             Else
@@ -189,18 +190,21 @@ Friend Class SelectItemsToReimportDialog
         End Try
     End Sub
 
-    Private Sub PopulateItemsToReimport()
+    Private Function PopulateItemsToReimport() As Boolean
         Try
             For Each row As DataGridViewRow In ReimportContentGridView.Rows
                 ' Each item is matched by description, name and item source. Boolean.Parse needs
                 ' the text True or False, and one failing row stops the loop, leaving earlier rows
-                ' already updated.
+                ' already updated; the failure is logged and shown, and False keeps the dialog open.
                 _taskSettings.ReimportItems.Update(Boolean.Parse(row.Cells(ColumnSelect).Value.ToString()), row.Cells(ColumnActivityDescription).Value.ToString(), row.Cells(ColumnActivityName).Value.ToString(), row.Cells(ColumnItemSource).Value.ToString())
             Next
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(MeName, _PopulateReimportMethodName, ex.Message)
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
 
     Private Function HasAnyOneActivityChecked() As Boolean
         Dim hasAnyChecked As Boolean = False
@@ -284,7 +288,7 @@ Friend Class SelectItemsToReimportDialog
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         If HasAnyOneActivityChecked() Then
-            PopulateItemsToReimport()
+            If Not PopulateItemsToReimport() Then Return
             DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         Else
