@@ -195,4 +195,31 @@ Public Class ImportTaskWizardTests
         Assert.Equal(PermissionsExistingOptions.ReplaceExistingPermissionsWithSource, saved.PermissionsExistingOptions)
     End Sub
 
+    <Fact>
+    Public Sub NewDestinationTaskOpensTheWizardOnItsDescriptionPage()
+        ' A destination task's type opens the dynamic navigator (DynamicTaskPage), which adds its task page only for the
+        ' task types it knows; for another type the wizard still opens on its first page.
+        Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = String.Empty, .TaskType = "DestinationSharePointSite", .ISNewTask = True, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+        Dim wizardTimer As New Timer With {.Interval = 200}
+        AddHandler wizardTimer.Tick,
+            Sub()
+                For Each open As Form In Application.OpenForms
+                    If open.Visible AndAlso open.GetType().FullName = "TaskWizard.TaskWizardForm" Then
+                        wizardTimer.Stop()
+                        pages.Add(Find(open, "WizardPageContainerPanel").Controls(0).GetType().Name)
+                        open.DialogResult = DialogResult.Abort
+                        Return
+                    End If
+                Next
+            End Sub
+        wizardTimer.Start()
+        Try
+            Assert.Equal(DialogResult.Abort, configurator.ShowWizard())
+        Finally
+            wizardTimer.Dispose()
+        End Try
+        Assert.Equal({"DescriptionPage"}, pages)
+    End Sub
+
 End Class
