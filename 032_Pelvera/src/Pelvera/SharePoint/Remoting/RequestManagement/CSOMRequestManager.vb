@@ -79,6 +79,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", ex.Message, docUrl)
                     Return False
+                Finally
+                    If stream IsNot Nothing Then stream.Dispose()
                 End Try
             End Using
 
@@ -119,6 +121,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", ex.Message, docUrl)
             Finally
+                If stream IsNot Nothing Then stream.Dispose()
 
                 If (clientContext IsNot Nothing) Then
                     clientContext.Dispose()
