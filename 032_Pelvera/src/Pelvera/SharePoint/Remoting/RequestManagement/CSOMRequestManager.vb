@@ -196,13 +196,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End If
             Catch ex As Net.WebException
                 If Not ex.Response Is Nothing Then
-                    Dim resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
-
+                    Dim errString As String
                     ' The response body usually holds the server's own error text. It becomes the
                     ' message when it is not empty.
-                    Dim respStream As Stream = resp.GetResponseStream()
-                    Dim myReader As StreamReader = New StreamReader(respStream)
-                    Dim errString As String = myReader.ReadToEnd()
+                    Using resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
+                        Using myReader As StreamReader = New StreamReader(resp.GetResponseStream())
+                            errString = myReader.ReadToEnd()
+                        End Using
+                    End Using
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-web ex", siteUrl, docurl, ex.Message)
 
                     If String.IsNullOrEmpty(errString) = True Then
@@ -391,10 +392,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Net.WebException
                 error1 = ex.Message
                 If Not ex.Response Is Nothing Then
-                    Dim resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
-                    Dim respStream As Stream = resp.GetResponseStream()
-                    Dim myReader As StreamReader = New StreamReader(respStream)
-                    Dim errString As String = myReader.ReadToEnd()
+                    Dim errString As String
+                    Using resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
+                        Using myReader As StreamReader = New StreamReader(resp.GetResponseStream())
+                            errString = myReader.ReadToEnd()
+                        End Using
+                    End Using
                     ' An empty response body leaves ex.Message as the error text.
                     If String.IsNullOrEmpty(errString) = False Then
                         error1 = errString
