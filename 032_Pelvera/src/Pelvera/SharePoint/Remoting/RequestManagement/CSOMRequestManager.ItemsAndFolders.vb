@@ -78,13 +78,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         If (timeZoneList.ContainsKey(keys)) Then
                             Dim cultureinfo As New CultureInfo(list.Locale)
                             Dim datetimevalue As DateTime = DateTime.Now()
-                            ' On a failed parse TryParse sets the value to DateTime.MinValue, not
-                            ' the DateTime.Now assigned above.
-                            DateTime.TryParse(planningPropertyValues(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
+                            ' On a failed parse the field is not written.
+                            Dim isDateParsed As Boolean = DateTime.TryParse(planningPropertyValues(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                             ' Only the Kind changes, not the clock value: a parsed 10:00 with kind
                             ' Utc is sent as 10:00 UTC.
                             datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
-                            item(keys) = datetimevalue
+                            If isDateParsed Then item(keys) = datetimevalue
                         Else
                             item(keys) = planningPropertyValues(keys)
                         End If
@@ -182,9 +181,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 If (timeZoneList.ContainsKey(keys)) Then
                                     Dim cultureinfo As New CultureInfo(list.Locale)
                                     Dim datetimevalue As DateTime = DateTime.Now()
-                                    DateTime.TryParse(planningPropertyValues(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
+                                    Dim isDateParsed As Boolean = DateTime.TryParse(planningPropertyValues(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                                     datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
-                                    item(keys) = datetimevalue
+                                    If isDateParsed Then item(keys) = datetimevalue
                                 Else
                                     item(keys) = planningPropertyValues(keys)
                                 End If
@@ -329,9 +328,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             If (timeZoneList.ContainsKey(keys)) Then
                                 Dim cultureinfo As New CultureInfo(list.Locale)
                                 Dim datetimevalue As DateTime = DateTime.Now()
-                                DateTime.TryParse(planProp(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
+                                Dim isDateParsed As Boolean = DateTime.TryParse(planProp(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                                 datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
-                                lItem(keys) = datetimevalue
+                                If isDateParsed Then lItem(keys) = datetimevalue
                             Else
                                 lItem(keys) = planProp(keys)
                             End If
@@ -426,9 +425,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             If (timeZoneList.ContainsKey(keys)) Then
                                 Dim cultureinfo As New CultureInfo(list.Locale)
                                 Dim datetimevalue As DateTime = DateTime.Now()
-                                DateTime.TryParse(planProp(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
+                                Dim isDateParsed As Boolean = DateTime.TryParse(planProp(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                                 datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
-                                litem(keys) = datetimevalue
+                                If isDateParsed Then litem(keys) = datetimevalue
                             Else
                                 litem(keys) = planProp(keys)
                             End If
@@ -447,9 +446,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Dim datetimevalue As DateTime = DateTime.Now()
                             ' Here Modified is always labelled Utc, whatever timeZoneList says.
                             ' The first pass above used the kind from timeZoneList.
-                            DateTime.TryParse(planProp("Modified"), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
+                            Dim isDateParsed As Boolean = DateTime.TryParse(planProp("Modified"), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                             datetimevalue = New DateTime(datetimevalue.Ticks, System.DateTimeKind.Utc)
-                            litem("Modified") = datetimevalue
+                            If isDateParsed Then litem("Modified") = datetimevalue
                         End If
                         editorString = planProp("Editor")
                         If (Not String.IsNullOrEmpty(editorString)) Then
