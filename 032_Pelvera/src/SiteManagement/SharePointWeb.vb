@@ -127,9 +127,8 @@ Namespace SiteManagement
 
         ''' <summary>
         ''' This returns True only when AddGroup itself succeeded. Role and member failures after
-        ''' that are logged inside the helper methods and do not change the result. The helpers are
-        ''' called without exceptionMessage, so after a successful add the caller's message stays
-        ''' empty.
+        ''' that are logged inside the helper methods and do not change the result. Only the member
+        ''' helper is given exceptionMessage, so a role failure leaves the caller's message empty.
         ''' </summary>
         Public Function CreateGroup(ByVal group As SecurityGroup2, ByVal userMappings As List(Of NameValuePair), ByVal title As String, ByVal description As String, ByVal ownerLoginName As String, ByVal copyRoles As Boolean, ByRef exceptionMessage As String) As Boolean
 
@@ -176,7 +175,7 @@ Namespace SiteManagement
                         If copyRoles Then
                             AddGroupToRoles(group.Roles, group.LoginName, MThServer)
                         End If
-                        AddUsersToGroup(group.Members, userMappings, group.LoginName, MThServer)
+                        AddUsersToGroup(group.Members, userMappings, group.LoginName, MThServer, exceptionMessage)
                     End If
 
                     If Not MThServer Is Nothing Then
