@@ -76,4 +76,20 @@ Public Class CsomJobTests
         Assert.Equal("Approve budget", CStr(stored("Title")))
     End Sub
 
+    <Fact>
+    Public Sub UpdatedDateField_GivenTextThatIsNoDate_IsNotWritten()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+        Dim entry As SPFile = tasks.Root.Files.Cast(Of SPFile)().Single(Function(e) CStr(e("Title")) = "Prepare budget")
+        Dim itemId As Integer = CInt(entry("ID"))
+        Dim item As SPListItem = tasks.GetFastItem(entry.Name, entry.Url, itemId)
+        item.SetMetadataValue("DueDate", "next week")
+        item.SetDateTimeList("DueDate", DateTimeKind.Local)
+        Assert.True(item.UpdateMetadata())
+
+        Dim again As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim stored As SPFile = again.Lists(CsomSite.ListTitle).Root.Files.Cast(Of SPFile)().Single(Function(f) CInt(f("ID")) = itemId)
+        Assert.Null(stored("DueDate"))
+    End Sub
+
 End Class
