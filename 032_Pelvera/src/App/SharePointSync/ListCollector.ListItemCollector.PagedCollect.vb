@@ -145,7 +145,9 @@ Namespace App.SharePointSync
                                 _views.Credentials = _context.Credentials
                                 _context.ApplySoapAuthentication(_views, request.Url)
                                 _batchElement2 = _views.GetView(request.ListGuid.ToString(), request.ViewGuid.ToString())(SharePointDefinition.ResourceStrings.got())
-                                _clonedViewNode = _batchElement2.CloneNode(True)
+                                If _batchElement2 IsNot Nothing Then
+                                    _clonedViewNode = _batchElement2.CloneNode(True)
+                                End If
 
 
                             Catch soapEx As SoapException
@@ -215,9 +217,8 @@ Namespace App.SharePointSync
                                 ' matched on trimmed, case-insensitive internal names. A view
                                 ' field matching twice reaches the duplicate Add and is logged.
                                 For Each field As XmlElement In _batchElement2
-                                    Dim fieldInternalName As String = fieldsChildElement.Attributes(SharePointDefinition.ResourceStrings.ekt()).Value
-
                                     Try
+                                        Dim fieldInternalName As String = fieldsChildElement.Attributes(SharePointDefinition.ResourceStrings.ekt()).Value
 
                                         If String.Equals(field.Attributes(SharePointDefinition.ResourceStrings.ekt()).Value.Trim(), fieldInternalName.Trim(), StringComparison.InvariantCultureIgnoreCase) Then
 
@@ -522,7 +523,7 @@ Namespace App.SharePointSync
 
                         ' Uses &= on an element created fresh at the start of each call, so
                         ' fragments do not pile up across calls.
-                        _rootElement.InnerXml &= SharePointDefinition.ResourceStrings.hft() & _currentUrl & SharePointDefinition.ResourceStrings.hfu() & _closingTag
+                        _rootElement.InnerXml &= SharePointDefinition.ResourceStrings.hft() & System.Security.SecurityElement.Escape(_currentUrl) & SharePointDefinition.ResourceStrings.hfu() & _closingTag
 
 
                         Try
