@@ -58,7 +58,7 @@ Namespace App.SharePointSync
                                 ' element, the URL element and the closing tag are all rebuilt
                                 ' here before the next request is sent.
                                 Me._rootElement.InnerXml = agoLimitCondition
-                                Me._rootElement.InnerXml = Me._rootElement.InnerXml & $"{UrlStartTag()}{Me._currentUrl}{UrlEndTag()}{Me._closingTag}"
+                                Me._rootElement.InnerXml = Me._rootElement.InnerXml & $"{UrlStartTag()}{System.Security.SecurityElement.Escape(Me._currentUrl)}{UrlEndTag()}{Me._closingTag}"
                                 ' True means the server returned a paging token, so another page
                                 ' follows. This flag drives the resume below and HasMoreDataExist.
                                 _isCollecting = True
