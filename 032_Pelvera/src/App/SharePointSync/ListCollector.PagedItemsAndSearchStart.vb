@@ -51,7 +51,7 @@ Namespace App.SharePointSync
                                 ' then appended after the token.
                                 _rootElement.InnerXml = ListGuid
                                 With _rootElement
-                                    .InnerXml = .InnerXml & ResourceStrings.LogMessages.QueryOptionsSeparator() & _currentUrl & ResourceStrings.LogMessages.QueryOptionsClosing() & _closingTag
+                                    .InnerXml = .InnerXml & ResourceStrings.LogMessages.QueryOptionsSeparator() & System.Security.SecurityElement.Escape(_currentUrl) & ResourceStrings.LogMessages.QueryOptionsClosing() & _closingTag
                                 End With
                                 ' This flag drives the Finally block below. True fetches another
                                 ' page; False releases the lists service and reports the end
