@@ -73,6 +73,7 @@ Namespace App.SharePointSync
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ListItemsCategory(), ResourceStrings.LogMessages.CollectErrorSource(), ex.Message)
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ListItemsCategory(), ResourceStrings.LogMessages.CollectErrorSource(), ResourceStrings.LogMessages.BatchDetailPrefix() & CStr(_errorBatchIndex) & ResourceStrings.LogMessages.BatchDetailSuffix())
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ListItemsCategory(), ResourceStrings.LogMessages.CollectErrorSource(), ResourceStrings.LogMessages.BatchDetailPrefix() & _rootElement.InnerXml & ResourceStrings.LogMessages.QueryDetailSuffix())
+                            Throw
                         End Try
 
                         If _batchCount = _batchIndex Then
