@@ -346,6 +346,7 @@ Partial Public Class ListCollector
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_VERSION_ERROR, New Object() {ex.Message, target.Url, target.RelativeUrl, target.ServerRelativeUrl, target.ItemID})
+            Throw New SiteManagement.CollectionException(DESConstants.TargetManagement_ERR_COLLECT_VERSION_ERROR, ex)
 
         Finally
             If Not versions Is Nothing Then
@@ -354,8 +355,8 @@ Partial Public Class ListCollector
             End If
         End Try
 
-        ' This phase runs only when the fetch returned a node. A non-SOAP failure above leaves
-        ' node as Nothing, so the method ends without reporting anything and without throwing.
+        ' This phase runs only when the fetch returned a node. A failure above is rethrown as
+        ' CollectionException, so it never reaches this point.
         Try
             If Not node Is Nothing Then
 
