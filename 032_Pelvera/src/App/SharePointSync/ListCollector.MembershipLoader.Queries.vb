@@ -145,12 +145,12 @@ Namespace App.SharePointSync
                             _backoffTicks += 100
                             _queryAttempts = _queryAttempts + 1
                             ' With _queryAttempts starting from 0, attempts 1 to 4 restart the
-                            ' search and return without signalling. Attempt 6 onward ends the
+                            ' search and return without signalling. Attempt 5 onward ends the
                             ' wait.
                             If _queryAttempts < 5 Then
                                 StartSearch(_request)
                                 Exit Sub
-                            ElseIf _queryAttempts > 5 Then
+                            Else
                                 _completedEvent.Set()
                                 Exit Sub
                             End If
@@ -162,6 +162,7 @@ Namespace App.SharePointSync
                     ' through to the page-size checks at the end.
                     If _retryCount = 0 Then
                         Try
+                            _recordNodes = Nothing
                             _document = New XmlDocument()
                             _document.LoadXml(ResourceStrings.LogMessages.XmlDeclaration() & queryResultString)
                             _recordNodes = _document.GetElementsByTagName(ResourceStrings.LogMessages.ValueNode())
