@@ -137,7 +137,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         If Me.ael < 5 Then
                             Me.aem(Me.EpQHT)
                             Return
-                        ElseIf Me.ael > 5 Then
+                        Else
                             Me.aei.Set()
                             Return
                         End If
@@ -149,9 +149,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me._retryCount = 0 Then
 
                         Try
+                            Me.aej = Nothing
                             Me.ctTJP = New XmlDocument
-                            ' If LoadXml throws, aej and aee keep whatever they held from an
-                            ' earlier call, and the hit loop below runs on that list.
+                            ' If LoadXml throws, aej stays Nothing, so the hit loop below does not
+                            ' run on the list of an earlier call.
                             Me.ctTJP.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
                             Me.aej = Me.ctTJP.GetElementsByTagName("Properties")
                             Me.aee = Me.ctTJP.GetElementsByTagName("TotalAvailable")
