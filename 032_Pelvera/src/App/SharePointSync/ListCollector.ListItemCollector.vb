@@ -126,6 +126,7 @@ Partial Public Class ListCollector
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                     ResourceStrings.LogMessages.iha,
                         ResourceStrings.LogMessages.ecc, ResourceStrings.LogMessages.џ, ex.Message)
+                        Throw
                     End Try
                 End If
                 ' The view's own fields are fetched only when the query supplied none and a view
