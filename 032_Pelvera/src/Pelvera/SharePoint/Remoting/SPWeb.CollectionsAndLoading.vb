@@ -596,6 +596,8 @@ Partial Public Class SPWeb
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "IsPublishingFeatureActivated-soap", ex.Detail.InnerText)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "IsPublishingFeatureActivated", ex.Message)
+        Finally
+            newobject.Dispose()
         End Try
 
         Return IsPublishingActivated
