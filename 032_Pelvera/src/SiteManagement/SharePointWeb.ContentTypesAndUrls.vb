@@ -425,6 +425,8 @@ Namespace SiteManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.ClassName(), MessageStrings.ErrorIsFeatureActivatedSoap(), strActivatedFeatureName, ex.Detail.InnerText)
             Catch exp As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.ClassName(), MessageStrings.ErrorIsFeatureActivated(), strActivatedFeatureName, exp.Message)
+            Finally
+                objWebs.Dispose()
             End Try
             Return featureActivated
         End Function
