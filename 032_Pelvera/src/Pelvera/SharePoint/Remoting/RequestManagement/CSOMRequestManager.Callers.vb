@@ -113,7 +113,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return HasUniqueListPermission(web, listId)
         End Function
 
-        Friend Sub PrepareSPField(ByVal web As SPWeb, ByVal listId As Guid, ByRef enableContentType As Boolean, ByVal onQuickLaunch As Boolean)
+        Friend Sub PrepareSPField(ByVal web As SPWeb, ByVal listId As Guid, ByRef enableContentType As Boolean, ByRef onQuickLaunch As Boolean)
             LoadListProperties(web, listId, enableContentType, onQuickLaunch)
         End Sub
 
