@@ -61,8 +61,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Catch webEx As WebException
 
                                 ' Only a 403 under the federated provider is retried, once, after
-                                ' ex.RefreshContext. Other web errors are not retried here.
-                                If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
+                                ' ex.RefreshContext. Other web errors are rethrown.
+                                If webEx.Response IsNot Nothing AndAlso CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - extend (local caching)", "Retry", DateTime.Now)
                                     m_HttpRequestManager.RefreshContext()
@@ -76,6 +76,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                     clientContext.ExecuteQuery()
 
+                                Else
+                                    Throw
                                 End If
 
                             End Try
@@ -154,7 +156,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' This uses the same single retry rule as the cache branch: a 403
                                 ' under the federated provider only.
-                                If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
+                                If webEx.Response IsNot Nothing AndAlso CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - extend", "Retry", DateTime.Now)
                                     m_HttpRequestManager.RefreshContext()
@@ -164,6 +166,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                     clientContext.ExecuteQuery()
 
+                                Else
+                                    Throw
                                 End If
 
                             End Try
@@ -215,7 +219,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Catch webEx As WebException
 
 
-                            If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
+                            If webEx.Response IsNot Nothing AndAlso CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - not extend", "Retry", DateTime.Now)
                                 m_HttpRequestManager.RefreshContext()
@@ -228,6 +232,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                                                                    Function(item) item.Id,
                                                                                      Function(item) item.ParentWebUrl))
                                 clientContext.ExecuteQuery()
+                            Else
+                                Throw
                             End If
 
                         End Try
