@@ -78,9 +78,10 @@ Namespace Pelvera.SharePoint.Remoting.SiteDataManagement
 
 
             Catch ex As Exception
-                ' The failure is logged and not rethrown, so the call goes on without the header
-                ' instead of failing.
+                ' The failure is logged. A failed base call is rethrown; otherwise the call goes on
+                ' without the header instead of failing.
                 Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteDataRequest.SoapExtension", "GetWebRequest", "Failed to add header:" + ex.Message)
+                If retValue Is Nothing Then Throw
 
             End Try
 
