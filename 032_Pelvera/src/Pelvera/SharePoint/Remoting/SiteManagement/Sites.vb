@@ -40,6 +40,7 @@ Namespace Pelvera.SharePoint.Remoting.SiteManagement
                 End If
             Catch exp As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SitesRequest.SoapExtension", "GetWebRequest", "Failed to add header:" & exp.Message)
+                If webRequest Is Nothing Then Throw
             End Try
             Return webRequest
         End Function
