@@ -50,9 +50,10 @@ Namespace Pelvera.SharePoint.Remoting.TaxonomyManagement
                 End If
 
             Catch ex As Exception
-                ' A failure here is only logged. If MyBase.GetWebRequest itself threw, webReq is
-                ' still Nothing and Nothing is returned.
+                ' A failure here is logged. If MyBase.GetWebRequest itself threw, webReq is still
+                ' Nothing and the exception is rethrown.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Taxonomywebservice.SoapExtension", "GetWebRequest", String.Concat("Failed to add header:", ex.Message))
+                If webReq Is Nothing Then Throw
             End Try
             Return webReq
         End Function
