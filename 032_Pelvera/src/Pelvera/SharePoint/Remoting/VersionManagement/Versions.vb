@@ -71,6 +71,7 @@ Namespace Pelvera.SharePoint.Remoting.VersionManagement
                 
             Catch e As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("VersionsRequest.SoapExtension", "GetWebRequest", ("Failed to add header:" + e.Message))
+                If request Is Nothing Then Throw
             End Try
             Return request
         End Function
