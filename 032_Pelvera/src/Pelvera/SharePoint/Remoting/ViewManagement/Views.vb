@@ -65,9 +65,10 @@ Namespace Pelvera.SharePoint.Remoting.ViewManagement
                     Webrequest.Headers.Add("X-FORMS_BASED_AUTH_ACCEPTED", "f")
                 End If
             Catch ex As Exception
-                ' Any failure is logged and not rethrown. If only adding the header failed, the
-                ' request goes out without it. If the base call failed, Nothing is returned.
+                ' Any failure is logged. If only adding the header failed, the request goes out
+                ' without it. If the base call failed, the exception is rethrown.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ViewRequest.SoapExtension", "GetWebRequest", "Failed to add header:" & ex.Message)
+                If Webrequest Is Nothing Then Throw
             End Try
             Return Webrequest
         End Function
