@@ -90,6 +90,7 @@ Namespace Pelvera.SharePoint.Remoting.WebManagement
                 End If
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("WebRequest.SoapExtension", "GetWebRequest", "Failed to add header:" & ex.Message)
+                If request Is Nothing Then Throw
             End Try
             Return request
         End Function
