@@ -1453,7 +1453,7 @@ Namespace Pelvera.SharePoint.Remoting.WebPartPagesManagement
         '''<remarks/>
         Protected Overrides Function GetWebRequest(ByVal uri As System.Uri) As System.Net.WebRequest
             ' Stays Nothing if the base call throws. In that case the method logs the error and
-            ' returns Nothing.
+            ' rethrows it.
             Dim w As System.Net.WebRequest = Nothing
             Try
                 ' The base class builds the request with this client's URL, credentials and other
@@ -1468,13 +1468,13 @@ Namespace Pelvera.SharePoint.Remoting.WebPartPagesManagement
                     w.Headers.Add("X-FORMS_BASED_AUTH_ACCEPTED", "f")
                 End If
             Catch e As Exception
-                ' A failure while creating the request or adding the header is logged and
-                ' swallowed, not rethrown. If only the header failed, the request still goes out
+                ' A failure while creating the request or adding the header is logged. A failed
+                ' creation is rethrown; if only the header failed, the request still goes out
                 ' without it.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SiteDataRequest.SoapExtension", "GetWebRequest", "Failed to add header:" & e.Message)
+                If w Is Nothing Then Throw
             End Try
-            ' Returns whatever request was built, possibly without the header, or Nothing if
-            ' creation itself failed.
+            ' Returns the request that was built, possibly without the header.
             Return w
         End Function
 
