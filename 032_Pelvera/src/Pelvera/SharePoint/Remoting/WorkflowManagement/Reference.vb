@@ -74,6 +74,7 @@ Namespace Pelvera.SharePoint.Remoting.WorkflowManagement
                 End If
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(SharePointDefinition.ResourceStrings.iea(), SharePointDefinition.ResourceStrings.dyi(), SharePointDefinition.ResourceStrings.dyj() & ex.Message)
+                If request Is Nothing Then Throw
             End Try
             Return request
         End Function
