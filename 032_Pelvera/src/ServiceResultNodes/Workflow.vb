@@ -27,14 +27,14 @@ Namespace ServiceResultNodes
 
         ''' <summary>
         ''' Adds one header to every outgoing request. Which value it gets depends on
-        ''' IncludeFormsAuthAcceptedHeader. Any exception is logged and swallowed rather than
-        ''' rethrown.
+        ''' IncludeFormsAuthAcceptedHeader. Any exception is logged; it is rethrown only when the
+        ''' base call failed.
         ''' </summary>
         Protected Overrides Function GetWebRequest(uri As System.Uri) As System.Net.WebRequest
             Dim request As System.Net.WebRequest = Nothing
             Try
-                ' If the base call throws, request stays Nothing and Nothing is returned to the
-                ' caller. If only Headers.Add throws, the request is returned without the header.
+                ' If the base call throws, request stays Nothing and the exception is rethrown.
+                ' If only Headers.Add throws, the request is returned without the header.
                 request = MyBase.GetWebRequest(uri)
                 If (IncludeFormsAuthAcceptedHeader) Then
                     request.Headers.Add(ServiceStrings.Θ(), ServiceStrings.Ι())
@@ -42,9 +42,10 @@ Namespace ServiceResultNodes
                     request.Headers.Add(ServiceStrings.Θ(), ServiceStrings.Κ())
                 End If
             Catch ex As System.Exception
-                ' The log text is ServiceStrings.Ξ() followed by the exception message. The
-                ' request is still returned.
+                ' The log text is ServiceStrings.Ξ() followed by the exception message. A request
+                ' that was created is still returned.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ServiceStrings.hlz(), ServiceStrings.Μ(), ServiceStrings.Ξ() & ex.Message)
+                If request Is Nothing Then Throw
             End Try
             Return request
         End Function
