@@ -114,9 +114,11 @@ Namespace ServiceResults
                 End If
                 
             Catch ex As Exception
-                ' Only the exception message is logged, and the exception is not rethrown.
+                ' Only the exception message is logged. It is rethrown only when no request was
+                ' created.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("WebPartPagesWebService-GetWebRequest-Exception", _
                     "ErrorAddRemoteListAccept", "EWSSFI : Exception caught was: " & ex.Message)
+                If w Is Nothing Then Throw
             End Try
             
             Return w
