@@ -92,4 +92,16 @@ Public Class CsomJobTests
         Assert.Null(stored("DueDate"))
     End Sub
 
+    <Fact>
+    Public Sub Item_IsFoundByADisplayFormUrlWithFurtherParameters()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+        Dim url As String = tasks.AbsoluteUrl.TrimEnd("/"c) & "/DispForm.aspx?ID=1&Source=" & Uri.EscapeDataString(tasks.AbsoluteUrl)
+
+        Dim item As SPListItem = web.GetItem(url)
+
+        Assert.NotNull(item)
+        Assert.Equal(1, item.ID)
+    End Sub
+
 End Class
