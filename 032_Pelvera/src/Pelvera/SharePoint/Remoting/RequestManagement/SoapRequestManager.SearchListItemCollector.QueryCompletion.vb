@@ -106,6 +106,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me.aeo()
                     ElseIf result.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException") Then
                         Me.EpQHT.SearchQuery.ErrorMessage = ("Property doesn't exist or is used in a manner inconsistent with schema settings.")
+                        Me._retryCount = 0
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
                     ElseIf result.Contains("ERROR_NO_RESULTS_FOUND") Then
                         Me.aei.Set()
