@@ -1716,7 +1716,7 @@ Namespace Pelvera.SharePoint.Remoting
                     If String.IsNullOrEmpty(FolderUrl) Then
                         options.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>")
                     Else
-                        options.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns><Folder>" & FolderUrl & "</Folder>")
+                        options.Append("<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns><Folder>" & HttpUtility.HtmlEncode(FolderUrl) & "</Folder>")
                     End If
 
                     ' The Folder option limits the search to this folder. The scope attribute
@@ -1831,7 +1831,7 @@ Namespace Pelvera.SharePoint.Remoting
                 queryOptions = queryDoc.CreateNode(XmlNodeType.Element, "QueryOptions", "")
                 ' The Folder option takes a list-relative path. This method uses the web services
                 ' on every server version.
-                queryOptions.InnerXml = "<Folder>" & ToRelativeFolderPath(FolderUrl) & "</Folder>"
+                queryOptions.InnerXml = "<Folder>" & HttpUtility.HtmlEncode(ToRelativeFolderPath(FolderUrl)) & "</Folder>"
 
                 Dim viewFields As XmlNode = queryDoc.CreateElement("ViewFields")
                 viewFields.InnerXml = "<FieldRef Name='ID' />"
