@@ -244,6 +244,16 @@ Public Class SharePointJobsTests
         Assert.Equal({"Prepare budget"}, search.Found.Select(Function(r) r.Title))
     End Sub
 
+    <Fact>
+    Public Sub Search_WithoutAQuery_EndsWithNothingFound()
+        Dim manager As HttpRequestManager = _site.Windows()
+        Dim web As SPWeb = manager.Connect(_site.SiteUrl)
+        Dim search As New SearchRequest(web.Url, Nothing)
+        Dim run As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() manager.SendRequest(RequestType.CollectSearchResult, search, False, ""))
+        Assert.True(run.Wait(TimeSpan.FromMinutes(1)))
+        Assert.Empty(search.Found)
+    End Sub
+
     ''' <summary>The advanced search's request: keeps what the search service finds.</summary>
     Private NotInheritable Class SearchRequest
         Implements Search.ISearchCollectRequest
