@@ -409,7 +409,7 @@ Public Class HttpRequestManager
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message)
             If ex.InnerException IsNot Nothing AndAlso TypeOf (ex.InnerException) Is SoapException Then
                 Dim soapEx As SoapException = CType(ex.InnerException, SoapException)
-                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message, soapEx.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
             End If
             ' Both failure paths block the calling thread for 10 seconds. A RemotingException is
             ' rethrown; any other exception ends here and the caller sees a normal return.
