@@ -58,10 +58,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' as Nothing and no aggregations are sent.
                 updateView = views.UpdateView(listName, newViewName, Nothing, queryNode, viewFieldsNode, CType(IIf(aggregationsNode Is Nothing, Nothing, aggregationsNode), XmlNode), Nothing, rowLimitNode)
             Catch ex As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateListView", ex.Message, ex.Detail.InnerText, listWebUrl, listName, viewName)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateListView", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), listWebUrl, listName, viewName)
                 ' The SOAP detail text becomes the message of the wrapped exception, and the
                 ' SoapException is kept as the inner exception.
-                Throw New RemotingException(ex.Detail.InnerText, ex)
+                Throw New RemotingException(If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), ex)
             Finally
                 ' Each call creates its own proxy and disposes it whether the call succeeds or
                 ' throws, so no proxy is shared between operations.
@@ -95,8 +95,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 queryNode = XmlSerializationManager(Of ViewDescriptor).GetXmlNode(descriptor, "ViewDescriptor/Query")
                 updateView = views.UpdateView(listName, viewName, Nothing, queryNode, viewFieldsNode, Nothing, Nothing, rowLimitNode)
             Catch ex As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListView", ex.Message, ex.Detail.InnerText, listWebUrl, listName, viewName)
-                Throw New RemotingException(ex.Detail.InnerText, ex)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateListView", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), listWebUrl, listName, viewName)
+                Throw New RemotingException(If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), ex)
             Finally
                 If Not views Is Nothing Then
                     views.Dispose()
@@ -120,8 +120,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 deleteView = True
             Catch ex As SoapException
                 deleteView = False
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "DeleteListView", ex.Message, ex.Detail.InnerText, listWebUrl, listName, viewName)
-                Throw New RemotingException(ex.Detail.InnerText, ex)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "DeleteListView", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), listWebUrl, listName, viewName)
+                Throw New RemotingException(If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), ex)
             Finally
                 If Not views Is Nothing Then
                     views.Dispose()
@@ -163,8 +163,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 requestManager.AssociateCredentialConfiguration(lists, listWebUrl)
                 createdList = lists.AddList(listName, listDescription, templateID)
             Catch ex As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateListXmlResult", ex.Message, ex.Detail.InnerText, listWebUrl, listName, listDescription)
-                Throw New RemotingException(ex.Detail.InnerText, ex)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CreateListXmlResult", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), listWebUrl, listName, listDescription)
+                Throw New RemotingException(If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), ex)
             Finally
                 If Not lists Is Nothing Then
                     lists.Dispose()
@@ -184,8 +184,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 requestManager.AssociateCredentialConfiguration(lists, listWebUrl)
                 lists.DeleteAttachment(listName, itemID, fileName)
             Catch ex As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "DeleteAttachment", ex.Message, ex.Detail.InnerText, listWebUrl, listName, itemID, fileName)
-                Throw New RemotingException(ex.Detail.InnerText, ex)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "DeleteAttachment", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), listWebUrl, listName, itemID, fileName)
+                Throw New RemotingException(If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), ex)
             Finally
                 If Not lists Is Nothing Then
                     lists.Dispose()
