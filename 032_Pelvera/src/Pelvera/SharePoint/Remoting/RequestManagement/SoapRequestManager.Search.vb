@@ -79,7 +79,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Next
                 End If
             Catch ex As SoapException
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectManagedProperties", ex.Message, ex.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectManagedProperties", ex.Message, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
 
             Catch exc As System.ServiceModel.FaultException(Of System.ServiceModel.ExceptionDetail)
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectManagedProperties", exc.Message)
