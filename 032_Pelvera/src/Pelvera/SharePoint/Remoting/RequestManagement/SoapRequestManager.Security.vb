@@ -35,8 +35,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     userGroupService.AddRoleDef(roleName, description, permissionMask)
                 End If
             Catch exception2 As SoapException
-                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddRoleDefinition", roleName, exception2.Detail.InnerText)
-                Throw New RemotingException(exception2.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddRoleDefinition", roleName, If(exception2.Detail IsNot Nothing, exception2.Detail.InnerText, exception2.Message))
+                Throw New RemotingException(If(exception2.Detail IsNot Nothing, exception2.Detail.InnerText, exception2.Message))
             Finally
                 If (Not userGroupService Is Nothing) Then
                     userGroupService.Dispose()
@@ -61,8 +61,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 userGroupService.RemoveRole(roleName)
             Catch exception1 As SoapException
                 Dim exception As SoapException = exception1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "DeleteRoleDefinition", exception.Detail.InnerText)
-                Throw New RemotingException(exception.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "DeleteRoleDefinition", If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
+                Throw New RemotingException(If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
             Finally
                 If (Not userGroupService Is Nothing) Then
                     userGroupService.Dispose()
@@ -87,8 +87,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 userGroupService.UpdateRoleDefInfo(oldRoleName, roleName, description, permissionMask)
             Catch exception1 As SoapException
                 Dim exception As SoapException = exception1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateRoleDefinition", exception.Detail.InnerText)
-                Throw New RemotingException(exception.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateRoleDefinition", If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
+                Throw New RemotingException(If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
             Finally
                 If (Not userGroupService Is Nothing) Then
                     userGroupService.Dispose()
@@ -114,8 +114,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End If
             Catch exception1 As SoapException
                 Dim exception As SoapException = exception1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateRoleDefinition", exception.Detail.InnerText)
-                Throw New RemotingException(exception.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "UpdateRoleDefinition", If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
+                Throw New RemotingException(If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
             Finally
                 If (Not userGroupService Is Nothing) Then
                     userGroupService.Dispose()
@@ -137,8 +137,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 permissionCollection = permissionService.GetPermissionCollection(listName, "List")
             Catch exception1 As SoapException
                 Dim exception As SoapException = exception1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetPermissionCollectionForList", exception.Detail.InnerText)
-                Throw New RemotingException(exception.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetPermissionCollectionForList", If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
+                Throw New RemotingException(If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
             Finally
                 If (Not permissionService Is Nothing) Then
                     permissionService.Dispose()
@@ -166,8 +166,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End If
             Catch exception1 As SoapException
                 Dim exception As SoapException = exception1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddUserCollection", exception.Detail.InnerText)
-                Throw New RemotingException(exception.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddUserCollection", If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
+                Throw New RemotingException(If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
             Finally
                 If (Not userGroupService Is Nothing) Then
                     userGroupService.Dispose()
@@ -189,8 +189,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 userGroupService.AddGroup(groupInfo.Name, CType(groupInfo.OwnerId, String), CStr(IIf(groupInfo.OwnerIsUser, "user", "group")), groupInfo.DefaultUserLoginName, groupInfo.Description)
             Catch exception1 As SoapException
                 Dim exception As SoapException = exception1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddGroup", exception.Detail.InnerText)
-                Throw New RemotingException(exception.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "AddGroup", If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
+                Throw New RemotingException(If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
             Finally
                 If (Not userGroupService Is Nothing) Then
                     userGroupService.Dispose()
@@ -213,8 +213,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 userGroupService.AddGroupToRole(roleName, groupName)
             Catch exception1 As SoapException
                 Dim exception As SoapException = exception1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.security", "AddGroup", groupName, roleName, exception.Detail.InnerText)
-                Throw New RemotingException(exception.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.security", "AddGroup", groupName, roleName, If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
+                Throw New RemotingException(If(exception.Detail IsNot Nothing, exception.Detail.InnerText, exception.Message))
             Finally
                 If (Not userGroupService Is Nothing) Then
                     userGroupService.Dispose()
