@@ -78,8 +78,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         users = service.GetUserCollectionFromGroup(request.Name)
                 End Select
             Catch soapEx As SoapException
-                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", request.Name, request.Type, soapEx.Detail.InnerText)
-                Throw New RemotingException(soapEx.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", request.Name, request.Type, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
+                Throw New RemotingException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
             Finally
                 If service Is Nothing = False Then
                     service.Dispose()
@@ -195,8 +195,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' "." asks for the web at the service URL itself.
                 webNode = webs.GetWeb(".")
             Catch soapEx As SoapException
-                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteWeb", soapEx.Detail.InnerText)
-                Throw New System.ApplicationException(soapEx.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteWeb", If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
+                Throw New System.ApplicationException(If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message))
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteWeb", ex.Message)
                 Throw New RemotingException(String.Format("Unable to get the web object of '{0}' due to the following error:{1}{2}{3}", webUrl, vbNewLine, vbNewLine, ex.Message))
@@ -471,7 +471,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Else
                 End If
             Catch soapEx As SoapException
-                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectArea", soapEx.Message, soapEx.Detail.InnerText, CType(request, IRequest).Url, request.AreaGuid)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectArea", soapEx.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), CType(request, IRequest).Url, request.AreaGuid)
                 Throw New RemotingException("CollectArea failed", soapEx)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectArea", ex.Message, CType(request, IRequest).Url, request.AreaGuid)
@@ -508,7 +508,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Else
                 End If
             Catch soapEx As SoapException
-                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectWeb", soapEx.Message, soapEx.Detail.InnerText, CType(request, IRequest).Url)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectWeb", soapEx.Message, If(soapEx.Detail IsNot Nothing, soapEx.Detail.InnerText, soapEx.Message), CType(request, IRequest).Url)
                 Throw New RemotingException("CollectSubWebs failed", soapEx)
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectWeb", ex.Message, CType(request, IRequest).Url)
