@@ -1977,11 +1977,12 @@ Partial Public Class SPFile
                 Dim webPartId As String = webpart.Attributes("ID").Value
 
                 If (webpart.NamespaceURI.Equals("http://schemas.microsoft.com/WebPart/v3", StringComparison.InvariantCultureIgnoreCase) Or webpart.NamespaceURI.Equals("http://microsoft.com/sharepoint/webpartpages", StringComparison.InvariantCultureIgnoreCase)) Then
-                    ' Zones are loaded once, on the first part in these namespaces. Later parts
-                    ' take their title from the zones.
+                    ' Zones are loaded once, on the first part in these namespaces. Each part
+                    ' takes its title from the zones.
                     If Me.m_WebPartZones Is Nothing Then
                         LoadWebPartZones(sourceFile)
-                    Else
+                    End If
+                    If Me.m_WebPartZones IsNot Nothing Then
                         Dim storageKeys = From n As WebPartZoneDetails In m_WebPartZones
                                           Where String.Equals(n.WebPartID.ToString, webPartId, StringComparison.InvariantCultureIgnoreCase)
                                           Select n.Title
@@ -2104,7 +2105,7 @@ Partial Public Class SPFile
                         End If
                     Else
                         Dim webpartDetail = New WebpartDetails()
-                        webpartDetail.Title = Me.Title
+                        webpartDetail.Title = strWebPartTitle
                         If Not Me.m_WebPartZones Is Nothing Then
                             For Each webpartZone As WebPartZoneDetails In Me.m_WebPartZones
                                 If (String.Equals(webpartZone.WebPartID.ToString(), webPartId)) Then
@@ -2115,19 +2116,17 @@ Partial Public Class SPFile
                         End If
                         webpartDetail.Xml = webpartXMLDoc.OuterXml
                         FailedWebparts.Add(webpartDetail)
-                        ' In Visual Basic "\n" is the two characters backslash and n, not a line
-                        ' break. Entries in the returned message are separated by that literal
-                        ' text.
-                        strMessage = strMessage + "[" + strWebPartTitle + "] Webpart could not be created" + "\n"
+                        ' Entries in the returned message are separated by line breaks.
+                        strMessage = strMessage + "[" + strWebPartTitle + "] Webpart could not be created" + vbNewLine
                         ' Reset after recording the failure so the next part is tried. The title
                         ' and zone kept here let the caller retry from FailedWebparts.
                         flgSuccess = True   'Bug 11104
                     End If
                 Catch ex2003 As SoapException
-                    strMessage = strMessage + ex2003.Detail.InnerText + "\n"
+                    strMessage = strMessage + ex2003.Detail.InnerText + vbNewLine
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFile", "CreateWebPart-1", ex2003.Detail.InnerText + strWebPartTitle + webpartXMLDoc.OuterXml)
                     Dim webpartDetail = New WebpartDetails()
-                    webpartDetail.Title = Me.Title
+                    webpartDetail.Title = strWebPartTitle
                     If Not Me.m_WebPartZones Is Nothing Then
                         For Each webpartZone As WebPartZoneDetails In Me.m_WebPartZones
                             If (String.Equals(webpartZone.WebPartID.ToString(), webPartId)) Then
@@ -2145,7 +2144,7 @@ Partial Public Class SPFile
                     webpartDetail.Xml = webpartXMLDoc.OuterXml
                     FailedWebparts.Add(webpartDetail)
                 Catch ex As Exception
-                    strMessage = strMessage + ex.Message + "\n"
+                    strMessage = strMessage + ex.Message + vbNewLine
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFile", "CreateWebPart-2", ex.Message + strWebPartTitle + webpartXMLDoc.OuterXml)
 
                 Finally
