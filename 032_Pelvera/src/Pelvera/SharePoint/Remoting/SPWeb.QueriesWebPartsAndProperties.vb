@@ -308,10 +308,10 @@ Partial Public Class SPWeb
                             Else
                                 ' The failed record keeps the zone and the rewritten XML, which is
                                 ' what CreateFailedWebparts needs for the retry. Title here is
-                                ' this web's title. status is set back to True so the next part
+                                ' the part's name. status is set back to True so the next part
                                 ' starts clean.
                                 webpartdetail = New WebpartDetails
-                                webpartdetail.Title = Title
+                                webpartdetail.Title = webpartname
                                 If (Not zoneDetailsList Is Nothing) Then
                                     For Each zonedetail In zoneDetailsList
                                         If String.Equals(zonedetail.WebPartID.ToString(), webpartId) Then
@@ -322,16 +322,16 @@ Partial Public Class SPWeb
                                 End If
                                 webpartdetail.Xml = webpartxmldoc.OuterXml()
                                 FailedWebparts.Add(webpartdetail)
-                                errorText = errorText + "[" + webpartname + "] Webpart could not be created" & "\n"
+                                errorText = errorText + "[" + webpartname + "] Webpart could not be created" & vbNewLine
                                 status = True
                             End If
                         Catch ex As SoapException
                             ' A SOAP fault raised while adding the part is handled like a False
                             ' status: the part is logged and queued with its XML.
-                            errorText = errorText + ex.Detail.InnerText + "\n"
+                            errorText = errorText + ex.Detail.InnerText + vbNewLine
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPweb", "CreateWebPart-e4", ex.Detail.InnerText + webpartname + webpartxmldoc.OuterXml)
                             webpartdetail = New WebpartDetails
-                            webpartdetail.Title = Title
+                            webpartdetail.Title = webpartname
                             If (Not zoneDetailsList Is Nothing) Then
                                 For Each zonedetail In zoneDetailsList
                                     If String.Equals(zonedetail.WebPartID.ToString(), webpartId) Then
@@ -342,15 +342,15 @@ Partial Public Class SPWeb
                             End If
                             webpartdetail.Xml = webpartxmldoc.OuterXml()
                             FailedWebparts.Add(webpartdetail)
-                            errorText = errorText + "[" + webpartname + "] Webpart could not be created" & "\n"
+                            errorText = errorText + "[" + webpartname + "] Webpart could not be created" & vbNewLine
                             status = True
                         End Try
                     Catch ex As SoapException
                         ' A fault raised before the XML is built queues a record with zone details
                         ' only.
-                        errorText = errorText + ex.Detail.InnerText + "\n"
+                        errorText = errorText + ex.Detail.InnerText + vbNewLine
                         Dim webpartdetail1 = New WebpartDetails
-                        webpartdetail1.Title = Title
+                        webpartdetail1.Title = webpartname
                         If (Not zoneDetailsList Is Nothing) Then
                             For Each zonedetail In zoneDetailsList
                                 If Object.Equals(zonedetail.WebPartID.ToString(), webpartnode.Attributes("ID").Value) Then
@@ -361,7 +361,7 @@ Partial Public Class SPWeb
                         End If
                         FailedWebparts.Add(webpartdetail1)
                     Catch ex As Exception
-                        errorText = errorText + ex.Message + "\n"
+                        errorText = errorText + ex.Message + vbNewLine
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "MigrateDefaultPageWebParts-2", ex.Message + webpartname)
                     Finally
                         ' Both list references are cleared after each part, so a lookup from one
