@@ -405,20 +405,20 @@ Public Class SPListItemVersionCollection
                 End If
                 'vti_history has some missing values of  SPListItemVersion
                 'So map that properties with SPListItemVersion as per SharePoint 2003
-                If Not collectedmetadata.ContainsKey("LinkFilename") Then
-                    ' This and the following mappings need FileLeafRef, Editor, Author and
-                    ' _UIVersionString to exist. If one is missing, an exception is thrown and the
-                    ' remaining versions are not processed.
+                If Not collectedmetadata.ContainsKey("LinkFilename") AndAlso collectedmetadata("FileLeafRef") IsNot Nothing Then
+                    ' This and the following mappings are made only when their source value
+                    ' (FileLeafRef, Editor, Author, _UIVersionString) is present; otherwise the
+                    ' key stays missing for this version.
                     collectedmetadata.Add("LinkFilename", collectedmetadata("FileLeafRef").ToString())
                 End If
-                If Not collectedmetadata.ContainsKey("vti_modifiedby") Then
+                If Not collectedmetadata.ContainsKey("vti_modifiedby") AndAlso collectedmetadata("Editor") IsNot Nothing Then
                     collectedmetadata.Add("vti_modifiedby", collectedmetadata("Editor").ToString())
                 End If
-                If Not collectedmetadata.ContainsKey("vti_author") Then
+                If Not collectedmetadata.ContainsKey("vti_author") AndAlso collectedmetadata("Author") IsNot Nothing Then
                     collectedmetadata.Add("vti_author", collectedmetadata("Author").ToString())
                 End If
 
-                If Not collectedmetadata.ContainsKey("vti_sourcecontrolversion") Then
+                If Not collectedmetadata.ContainsKey("vti_sourcecontrolversion") AndAlso collectedmetadata("_UIVersionString") IsNot Nothing Then
                     collectedmetadata.Add("vti_sourcecontrolversion", collectedmetadata("_UIVersionString").ToString())
                 End If
                 If collectedmetadata.ContainsKey("ContentTypeId") Then
