@@ -883,7 +883,7 @@ Namespace Pelvera.SharePoint.Remoting
                 result = Nothing
             Catch ex As SoapException
                 returnValue = -1
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPSite", "ResolvePrincipal", principalValue, ex.Detail.InnerText)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPSite", "ResolvePrincipal", principalValue, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
             Catch ex As Exception
                 returnValue = -1
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPSite", "ResolvePrincipal", principalValue, ex.Message)
