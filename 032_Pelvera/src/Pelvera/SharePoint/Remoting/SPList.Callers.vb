@@ -45,9 +45,13 @@ Namespace Pelvera.SharePoint.Remoting
             Dim rootFolder As String = ListAttribute(listXml, "RootFolder")
             If rootFolder.Length > 0 Then
                 ' As LoadList does from the default view URL: the list folder is the original URL,
-                ' and ServerRelativeUrl is one segment above it ("/" at the server root).
+                ' and ServerRelativeUrl is one segment above it, or two when that segment is the
+                ' web's Lists folder ("/" at the server root).
                 Me.m_originalServerRelativeUrl = rootFolder
                 Me.m_serverRelativeUrl = rootFolder.Substring(0, Math.Max(rootFolder.LastIndexOf("/"c), 0))
+                If Me.m_serverRelativeUrl.EndsWith("/Lists", StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(Me.m_serverRelativeUrl, Me.m_webFullUrl, StringComparison.InvariantCultureIgnoreCase) Then
+                    Me.m_serverRelativeUrl = Me.m_serverRelativeUrl.Substring(0, Me.m_serverRelativeUrl.LastIndexOf("/"c))
+                End If
                 If Me.m_serverRelativeUrl.Length = 0 Then Me.m_serverRelativeUrl = "/"
                 ' And its full address, as LoadList builds it (the object search matches a list by it).
                 If ParentWeb.Url.EndsWith(Me.m_webFullUrl, True, System.Globalization.CultureInfo.InvariantCulture) Then
