@@ -104,4 +104,15 @@ Public Class CsomJobTests
         Assert.Equal(1, item.ID)
     End Sub
 
+    <Fact>
+    Public Sub CustomListFolder_ReachedByItsAddress_ListsTheItems()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+
+        Dim folder As SPFolder = tasks.GetFolder(web.Url & "/Lists/Tasks")
+
+        Assert.Equal("/sites/test/Lists/Tasks", folder.RelativeUrl)
+        Assert.Equal(2, folder.Files.Count)
+    End Sub
+
 End Class
