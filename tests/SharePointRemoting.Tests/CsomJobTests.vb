@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Net
+Imports Microsoft.SharePoint.Client
 Imports Pelvera.SharePoint.Remoting
 Imports Xunit
 
@@ -114,5 +116,36 @@ Public Class CsomJobTests
         Assert.Equal("/sites/test/Lists/Tasks", folder.RelativeUrl)
         Assert.Equal(2, folder.Files.Count)
     End Sub
+
+    <Fact>
+    Public Sub OverwriteCheckIn_KeepsTheVersionHistory()
+        Using context As New ClientContext(_site.SiteUrl)
+            context.Credentials = New NetworkCredential(CsomSite.Login, CsomSite.Password, CsomSite.Domain)
+            Dim drafts As List = context.Web.Lists.Add(New ListCreationInformation With {.Title = "Drafts", .TemplateType = 101})
+            drafts.EnableVersioning = True
+            drafts.Update()
+            context.ExecuteQuery()
+            drafts.RootFolder.Files.Add(New FileCreationInformation With {.Url = "plan.txt", .Content = Text.Encoding.UTF8.GetBytes("first draft"), .Overwrite = True})
+            context.ExecuteQuery()
+        End Using
+        Dim before As Integer = VersionCount("/sites/test/Drafts/plan.txt")
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim plan As SPFile = web.Lists("Drafts").Root.Files.Cast(Of SPFile)().Single(Function(f) f.Name = "plan.txt")
+
+        Assert.True(plan.CheckOut())
+        Assert.True(plan.OverwriteCheckIn("same version"))
+
+        Assert.Equal(before, VersionCount("/sites/test/Drafts/plan.txt"))
+    End Sub
+
+    Private Function VersionCount(ByVal serverRelativeUrl As String) As Integer
+        Using context As New ClientContext(_site.SiteUrl)
+            context.Credentials = New NetworkCredential(CsomSite.Login, CsomSite.Password, CsomSite.Domain)
+            Dim versions As FileVersionCollection = context.Web.GetFileByServerRelativeUrl(serverRelativeUrl).Versions
+            context.Load(versions)
+            context.ExecuteQuery()
+            Return versions.Count
+        End Using
+    End Function
 
 End Class
