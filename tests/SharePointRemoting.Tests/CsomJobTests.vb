@@ -148,4 +148,11 @@ Public Class CsomJobTests
         End Using
     End Function
 
+    <Fact>
+    Public Sub ToByteArray_ReturnsExactlyTheStreamsBytes()
+        Dim content As Byte() = Enumerable.Range(0, 2500).Select(Function(i) CByte(i Mod 251)).ToArray()
+
+        Assert.Equal(content, SPUtility.ToByteArray(New MemoryStream(content)))
+    End Sub
+
 End Class
