@@ -133,7 +133,7 @@ Public Class SPQueryControl
                         _newLogicalNode.Nodes.Insert(0, Child)
                         _newLogicalNode.Nodes.Insert(1, LogicalNode)
                         Parent.Nodes.Insert(0, _newLogicalNode)
-                    ElseIf LogicalNode.Text = "<" & NodeAction & ">" Then
+                    ElseIf LogicalNode.Text = NodeAction Then
                         LogicalNode.Nodes.Insert(0, Child)
                     Else
                         Dim TempNode As SPQueryNode = Nothing
@@ -301,6 +301,9 @@ Public Class SPQueryControl
                 Dim selectedDate As DateTime = Me.dtValue.Value.Date
                 ' Month and day are not zero-padded; month 3 and day 5 end the value with "-3-5".
                 XmlValue = selectedDate.Year & "-" & selectedDate.Month & "-" & selectedDate.Day
+            ElseIf Field.Type = "Boolean" Then
+                valueString = Me.cmbBoolean.Text
+                XmlValue = valueString
             Else
                 valueString = Me.txtValue.Text
                 XmlValue = valueString
