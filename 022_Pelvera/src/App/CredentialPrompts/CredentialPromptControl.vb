@@ -117,15 +117,15 @@ Partial Public Class CredentialPromptControl
 
     Private Function ValidationOk() As Boolean
         Dim input As String = ProfileListCombo.Text.Trim()
-        ' IndexOf finds only the first separator, so only its position is tested. For "corp\" the
-        ' slash is at 4, which equals maxLength 4, so the name is rejected.
+        ' The first separator is tested against the start and the last one against the end. For
+        ' "corp\" the slash is at 4, which equals maxLength 4, so the name is rejected.
         Dim slash As Integer = input.IndexOf("\"c), amp As Integer = input.IndexOf("@"c), maxLength As Integer = input.Length - 1
         ' This must stay before the separator test. On empty input slash and maxLength are both -1
         ' and would compare equal.
         If String.IsNullOrEmpty(input) Then
             MessageBox.Show(FormulaStrings.EmptyUserNameMessage(), FormulaStrings.EmptyUserNameCaption(), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
-        ElseIf slash = 0 OrElse slash = maxLength OrElse amp = 0 OrElse amp = maxLength Then
+        ElseIf slash = 0 OrElse input.LastIndexOf("\"c) = maxLength OrElse amp = 0 OrElse input.LastIndexOf("@"c) = maxLength Then
             MessageBox.Show(FormulaStrings.InvalidUserNameMessage(), Usage.Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
         End If
