@@ -170,7 +170,7 @@ Namespace App.CredentialPrompts
                 If String.IsNullOrEmpty(enteredName) Then
                     MessageBox.Show("Please enter the user name.", "Login", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     Return False
-                ElseIf firstIndex = 0 OrElse firstIndex = maxLength OrElse lastIndex = 0 OrElse lastIndex = maxLength Then
+                ElseIf firstIndex = 0 OrElse enteredName.LastIndexOf("\"c) = maxLength OrElse lastIndex = 0 OrElse enteredName.LastIndexOf("@"c) = maxLength Then
                     MessageBox.Show("Please enter the valid user name in this format <domain\username> or <username@domain.com>.", Product.ShortName, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     Return False
                 End If
