@@ -49,10 +49,11 @@ Namespace CredentialDialogs
                 MessageBox.Show(AllListUpdatingWizard.ResourceStrings.ReviewEntriesMessage(), AllListUpdatingWizard.ResourceStrings.ErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
             End If
-            ' Rejects a "\" or "@" as the first or last character, judged by its first occurrence.
+            ' Rejects a "\" or "@" as the first or last character, judged by its first and last
+            ' occurrence.
             ' For example, "corp\" has Length 4 and the backslash at 4, so it fails, while
             ' "corp\bob" passes.
-            If (LastBackSlash = 0 OrElse LastBackSlash = Length OrElse LastAtSymbol = 0 OrElse LastAtSymbol = Length) Then
+            If (LastBackSlash = 0 OrElse ProfileItem.LastIndexOf("\"c) = Length OrElse LastAtSymbol = 0 OrElse ProfileItem.LastIndexOf("@"c) = Length) Then
                 MessageBox.Show(AllListUpdatingWizard.ResourceStrings.InvalidUserNameMessage(), Pelvera.Windows.Application.Usage.Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
             End If
