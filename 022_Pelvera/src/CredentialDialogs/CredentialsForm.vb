@@ -166,7 +166,7 @@ Public Class CredentialsForm
                 Return False
             End If
 
-            If BracketIndex = 0 OrElse BracketIndex = LastIndex OrElse AtSymbolIndex = 0 OrElse AtSymbolIndex = LastIndex Then
+            If BracketIndex = 0 OrElse UserName.LastIndexOf("\"c) = LastIndex OrElse AtSymbolIndex = 0 OrElse UserName.LastIndexOf("@"c) = LastIndex Then
                 MessageBox.Show(UNABLETOGETTOKEN, Pelvera.Windows.Application.Usage.Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
             End If
