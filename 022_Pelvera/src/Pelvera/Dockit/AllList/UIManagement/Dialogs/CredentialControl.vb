@@ -94,7 +94,7 @@ Public Class CredentialControl
         If String.IsNullOrEmpty(profile) Then
             MessageBox.Show(Labels.InvalidNetworkCrenditionsID, Labels.PelveraErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             isValid = False
-        ElseIf backSlash = 0 OrElse backSlash = index OrElse at = 0 OrElse at = index Then
+        ElseIf backSlash = 0 OrElse profile.LastIndexOf("\"c) = index OrElse at = 0 OrElse profile.LastIndexOf("@"c) = index Then
             MessageBox.Show(Labels.InvalidNetworkCrenditions, Product.ShortName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             isValid = False
         Else
