@@ -87,8 +87,8 @@ Namespace Pelvera.SharePoint.Remoting.UI.Utilities
 			' Nothing is checked when the current logon is used.
 			If Me.optUseUserContext.Checked Then
 				Dim cloneText As String = Me.txtUserName.Text.Trim
-				' Only the first backslash and first @ are checked. IndexOf gives -1 when absent,
-				' which matches neither 0 nor endindex once an empty name is rejected.
+				' The first backslash and @ are checked against the start and the last ones against
+				' the end. -1 when absent matches neither 0 nor endindex once an empty name is rejected.
 				Dim index As Integer = cloneText.IndexOf("\"c)
 				Dim at As Integer = cloneText.IndexOf("@"c)
 				Dim endindex As Integer = cloneText.Length - 1
@@ -101,7 +101,7 @@ Namespace Pelvera.SharePoint.Remoting.UI.Utilities
 					Return False
 				End If
 
-				If (index = 0 OrElse index = endindex) OrElse (at = 0 OrElse at = endindex) Then
+				If (index = 0 OrElse cloneText.LastIndexOf("\"c) = endindex) OrElse (at = 0 OrElse cloneText.LastIndexOf("@"c) = endindex) Then
 					MessageBox.Show( _
 						"Enter valid user name in any ONE of the following formats:" & vbCr & vbLf & "   - " + _
 					   "contoso\johndoe" & vbCr & vbLf & "   - johndoe@contoso" & vbCr & vbLf & "   - johndoe", "SPListM" _
