@@ -98,6 +98,9 @@ namespace Cache
             SetLastError = true, EntryPoint = "DeleteUrlCacheEntryA",
             CallingConvention = CallingConvention.StdCall)]
         static extern bool DeleteUrlCacheEntryA(IntPtr p0);
+        [DllImport("wininet.dll", SetLastError = true, EntryPoint = "FindCloseUrlCache",
+            CallingConvention = CallingConvention.StdCall)]
+        static extern bool FindCloseUrlCache(IntPtr p0);
         #endregion
 
         #region Define Api Constants
@@ -140,7 +143,8 @@ namespace Cache
             IntPtr handle = FindFirstUrlCacheGroup(0, 0, IntPtr.Zero, 0, ref groupId, IntPtr.Zero);
             // Only returns early when a group handle came back together with ErrorNoMoreItems;
             // otherwise enumeration continues regardless of the group result.
-            if (!handle.Equals(IntPtr.Zero) & ErrorNoMoreItems.Equals(Marshal.GetLastWin32Error())) { return urls; }
+            if (!handle.Equals(IntPtr.Zero) & ErrorNoMoreItems.Equals(Marshal.GetLastWin32Error())) { FindCloseUrlCache(handle); return urls; }
+            if (!handle.Equals(IntPtr.Zero)) { FindCloseUrlCache(handle); }
             //First call
             handle = FindFirstUrlCacheEntryA(null, IntPtr.Zero, ref entrySize);
             //Nomore Results
@@ -186,6 +190,7 @@ namespace Cache
             }
             // The buffer is freed only on normal loop exit; an exception inside the loop leaves it
             // allocated.
+            if (!handle.Equals(IntPtr.Zero)) { FindCloseUrlCache(handle); }
             Marshal.FreeHGlobal(buffer);
             return urls;
         }
@@ -199,7 +204,9 @@ namespace Cache
         private static System.DateTime ToLocalDateTime(ref FileTime time)
         {
             SystemTime systemTime = new SystemTime();
-            FileTimeToLocalFileTime(ref time, ref time);
+            FileTime localTime = new FileTime();
+            FileTimeToLocalFileTime(ref time, ref localTime);
+            time = localTime;
             FileTimeToSystemTime(ref time, ref systemTime);
             if (systemTime.Year != 0)
             {
