@@ -78,4 +78,19 @@ Public Class SiteTreePagingTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FilterListView_MatchesAValueColumnExactly()
+        Using form As New System.Windows.Forms.Form(), list As New FilterListView()
+            form.Controls.Add(list)
+            form.Show()
+            list.FilterMode = 1
+            list.FilterText = "ANN"
+            For Each author As String In {"ann", "anne", "bob"}
+                Dim name As String = author & ".docx"
+                list.AddItemWithValues(New FolderTreeNode(SPTreeNodeType.File, name, "http://host/docs/" & name, Nothing), New Object() {name, author})
+            Next
+            Assert.Equal({"ann.docx"}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        End Using
+    End Sub
+
 End Class
