@@ -27,4 +27,12 @@ Public Class FormPagesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FormsProxy_ReportsWhyItCouldNotBuildItsRequest()
+        Using client As New FormsSoapProxies.FormsSoapClient()
+            client.ServiceUrl = "unknown://127.0.0.1/sites/test/_vti_bin/Forms.asmx"
+            Assert.Throws(Of NotSupportedException)(Function() client.GetFormCollection(CsomSite.ListTitle))
+        End Using
+    End Sub
+
 End Class
