@@ -35,14 +35,14 @@ Public Class AddManagedPropertiesDialog
             ' Built-in names are checked only for versions up to MOSS2007. Later versions accept
             ' any non-blank name here.
             If Me.webVersion <= SPVersionFamily.SharePoint2007 Then
-                If Me.defaultColumnList.Count > 1 Then
+                If Me.defaultColumnList.Count > 0 Then
                     For Each listValue As String In Me.defaultColumnList
                         If String.Compare(listValue, FieldNameTextBox.Text.Trim(), StringComparison.InvariantCultureIgnoreCase) = 0 Then
                             Return True
                         End If
                     Next listValue
                 Else
-                    Return True
+                    Return False
                 End If
             End If
             Return False
@@ -79,7 +79,7 @@ Public Class AddManagedPropertiesDialog
     Public Sub AppendColumnValue(ByVal gridView As DataGridView)
         For loopVar As Integer = 0 To gridView.Rows.Count - 1
             ' Only the first row with the same name gets the new type.
-            If gridView.Item(0, loopVar).Value.Equals(Me.FieldNameTextBox.Text) Then
+            If gridView.Item(0, loopVar).Value.Equals(Me.FieldNameTextBox.Text.Trim()) Then
                 gridView.Item(1, loopVar).Value = Me.FieldTypeComboBox.Text
                 Exit Sub
             End If
