@@ -45,6 +45,14 @@ Public Class AdvancedSearchQueryTests
     End Sub
 
     <Fact>
+    Public Sub ManagedPropertiesDialog_OnA2007Site_TakesANewPropertyName()
+        Using dialog As New AddManagedPropertiesDialog(New SearchRules(), Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007)
+            dialog.FieldNameTextBox.Text = "ProjectCode"
+            Assert.False(dialog.CheckForDefaultColumnAlreadyExist())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RestQuery_KeepsValidRulesBesideAnUnreadableDate()
         Dim rules As New SearchRules()
         rules.searchScopeLevel = ScopeLevel.AllContentInIndex
