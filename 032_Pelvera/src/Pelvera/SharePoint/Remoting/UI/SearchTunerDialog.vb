@@ -78,6 +78,8 @@ Public Class SearchTunerDialog
 
     Private Sub SynchronizeSettings()
 
+        If _searchTunerSettings Is Nothing Then Return
+
         ' Scope is written back even when its panel is hidden, so it keeps the loaded or default
         ' choice.
         _searchTunerSettings.searchScopeLevel = IIf(AllContentIndexOption.Checked, ScopeLevel.AllContentInIndex, ScopeLevel.CurrentSiteAndSubSite)
