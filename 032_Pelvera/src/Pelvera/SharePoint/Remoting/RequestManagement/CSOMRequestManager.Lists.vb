@@ -82,14 +82,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ElseIf dateTimeList.ContainsKey(propNames) Then
                                 Dim regionalSetting As New System.Globalization.CultureInfo(targetList.Locale)
                                 Dim val As DateTime = DateTime.Now
-                                ' Dates are parsed in the list's locale. If parsing fails,
-                                ' TryParse sets val to DateTime.MinValue rather than keeping Now.
-                                DateTime.TryParse(propValues(propNames), regionalSetting, System.Globalization.DateTimeStyles.None, val)
+                                ' Dates are parsed in the list's locale. If parsing fails, the
+                                ' field is not written.
+                                Dim isDateParsed As Boolean = DateTime.TryParse(propValues(propNames), regionalSetting, System.Globalization.DateTimeStyles.None, val)
                                 ' The ticks are kept and only the kind from dateTimeList is
                                 ' attached, so no time conversion happens. For example, a parsed
                                 ' 10:00 stays 10:00, now marked Utc.
                                 val = New DateTime(val.Ticks, dateTimeList(propNames))
-                                item(propNames) = val
+                                If isDateParsed Then item(propNames) = val
                             Else
                                 item(propNames) = propValues(propNames)
                             End If
