@@ -331,7 +331,7 @@ Partial Public Class CSOMRequestManager
                             clientcontext.ExecuteQuery()
                         End If
                         ' Members are added even when isAssociateRoles is False.
-                        AddAssociatedUserToGroup_csom(group.Members, group.CSOMGroup, clientcontext, UserMapList)
+                        AddAssociatedUserToGroup_csom(group.Members, group.CSOMGroup, clientcontext, UserMapList, strError)
                     Catch exp As System.Exception
                         strError = "Could not associate role to the Group [" & group.Name & "]"
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedRolesToGroup-csom", strError, exp.Message)
