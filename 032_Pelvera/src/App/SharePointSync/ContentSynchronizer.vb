@@ -35,9 +35,9 @@ Namespace App.SharePointSync
                         ctx.ExecuteQuery()
                     Catch wex As WebException
                         ' Only a 403 in federated mode reloads the sign-in and repeats the query
-                        ' once. If the repeat fails, the outer handler logs it and the method
-                        ' returns False.
-                        If CType(wex.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden Then
+                        ' once. A web error other than a 403, and a failed repeat, go to the outer
+                        ' handler, which logs them and returns False.
+                        If wex.Response IsNot Nothing AndAlso CType(wex.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden Then
                             If (_contextProvider.Mode = Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.Federated) Then
                                 Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogMessages.ContentSynchronizerSource(), ResourceStrings.LogMessages.DownloadFileFailed(), ResourceStrings.LogMessages.RetryingWithRefreshedCredentials(), DateTime.Now)
                                 _contextProvider.ReloadFederatedContext()
@@ -45,6 +45,8 @@ Namespace App.SharePointSync
                                 ctx.ExecuteQuery()
                             End If
 
+                        Else
+                            Throw
                         End If
                     End Try
                     Dim _all As FileInformation = File.OpenBinaryDirect(_f.Context, uri)
