@@ -45,13 +45,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         clientContext.ExecuteQuery()
                     Catch ex As Net.WebException
                         ' A second attempt is made only for a 403 under the federated provider,
-                        ' after the manager refreshes its context. If the retry fails, the
-                        ' exception goes to the outer Catch and the method returns False.
-                        If CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso Me.m_HttpRequestManager.Provider = StsProvider.Federated Then
+                        ' after the manager refreshes its context. Other web errors, and a failed
+                        ' retry, go to the outer Catch and the method returns False.
+                        If ex.Response IsNot Nothing AndAlso CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso Me.m_HttpRequestManager.Provider = StsProvider.Federated Then
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", "Retry", DateTime.Now)
                             Me.m_HttpRequestManager.RefreshContext()
                             clientContext.Load(rawfile)
                             clientContext.ExecuteQuery()
+                        Else
+                            Throw
                         End If
 
                     End Try
