@@ -279,8 +279,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Catch webEx As WebException
 
                                     ' The root folder load is retried once on a federated 403,
-                                    ' repeating the same library filter.
-                                    If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
+                                    ' repeating the same library filter. Other web errors are rethrown.
+                                    If webEx.Response IsNot Nothing AndAlso CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - not extend (load root folder)", "Retry", DateTime.Now)
                                         m_HttpRequestManager.RefreshContext()
@@ -299,6 +299,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         End If
 
 
+                                    Else
+                                        Throw
                                     End If
 
                                 End Try
