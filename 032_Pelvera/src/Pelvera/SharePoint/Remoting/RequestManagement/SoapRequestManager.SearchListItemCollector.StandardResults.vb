@@ -78,9 +78,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' Reached once six retries have been used. ael counts these 2
                                 ' minute pauses and vedGhZ grows by 100 per pause, so after three
-                                ' pauses it is 300 higher. Below 5, aem is called again; above 5,
-                                ' the wait is released. At exactly 5 neither branch returns, so
-                                ' _retryCount is reset and this reply is parsed below.
+                                ' pauses it is 300 higher. Below 5, aem is called again; from 5
+                                ' on, the wait is released.
                                 isMatch = Me._retryCount > 5
                                 If isMatch Then
                                     Me._retryCount = 0
@@ -95,7 +94,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         Return
                                     End If
 
-                                    isMatch = Me.ael > 5
+                                    isMatch = Me.ael >= 5
                                     If isMatch Then
                                         Me.aei.[Set]()
                                         Return
@@ -112,6 +111,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     isMatch = (Me._retryCount = 0)
                     If isMatch Then
                         Try
+                            Me.aej = Nothing
                             Me.ctTJP = New System.Xml.XmlDocument()
                             Me.ctTJP.XmlResolver = Nothing
                             Me.ctTJP.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
