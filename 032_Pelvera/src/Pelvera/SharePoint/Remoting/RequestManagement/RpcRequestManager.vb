@@ -2762,8 +2762,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 bytesRead = source.Read(chunk, 0, 1024)
                 While bytesRead > 0
                     Buffer.BlockCopy(chunk, 0, content, offset, bytesRead)
+                    offset += bytesRead
                     bytesRead = source.Read(chunk, 0, 1024)
-                    offset += 1024
                 End While
                 Return content
             End Using
