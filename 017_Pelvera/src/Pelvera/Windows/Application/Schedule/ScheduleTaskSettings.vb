@@ -371,8 +371,8 @@ Partial Public Class ScheduleTaskSettings : Implements IScheduleTaskSettings, IS
 
         Dim bIsNewJob As Boolean = False
 
-        ' A disabled schedule is deleted rather than saved as disabled. A delete failure is only
-        ' logged, not shown to the user.
+        ' A disabled schedule is deleted rather than saved as disabled. A delete failure is
+        ' logged and raised to the caller.
         If Me.EnableSchedule Then
             ' bIsNewJob chooses between the create and update warning messages below.
             If Not IsTaskExists(ScheduleTaskName, True) Then objService.NewTask(ScheduleTaskName) : bIsNewJob = True
@@ -382,6 +382,7 @@ Partial Public Class ScheduleTaskSettings : Implements IScheduleTaskSettings, IS
                     DeleteTask(ScheduleTaskName)
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(My.msgs.ClassDescription, My.msgs.DeleteTaskErrorMessage, ex.Message, My.msgs.TaskNameLabel & ScheduleTaskName)
+                    Throw
                 End Try
             End If
 
