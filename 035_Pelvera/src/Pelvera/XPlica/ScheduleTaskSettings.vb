@@ -305,7 +305,7 @@ Public Class ScheduleTaskSettings
     End Sub
     ''' <summary>
     ''' Creates, updates or deletes the task to match these settings. Errors are shown or logged,
-    ''' not raised.
+    ''' not raised, but for a failed delete, which is logged and raised.
     ''' </summary>
     Public Sub SaveScheduleSettings() Implements IScheduleTaskSettings.SaveScheduleSettings
 
@@ -318,7 +318,7 @@ Public Class ScheduleTaskSettings
         blnTaskCreated = False
 
         ' When the schedule is disabled, the task is deleted and nothing else is saved. A delete
-        ' failure is logged, not raised. DeleteTask also quietly keeps a task that is running or
+        ' failure is logged and raised. DeleteTask also quietly keeps a task that is running or
         ' access-denied.
         If EnableSchedule Then
             If Not IsTaskExists(ScheduleTaskName) Then
@@ -333,6 +333,7 @@ Public Class ScheduleTaskSettings
                 Catch ex As Exception
                     ErrorLogger.ActiveErrorLogWriter.WriteToLog("ScheduleTaskSettings", "DeleteTask (Schedule Task)", _
                                                                 ex.Message, "Task Name: " & ScheduleTaskName)
+                    Throw
                 End Try
                 Exit Sub
             Else
