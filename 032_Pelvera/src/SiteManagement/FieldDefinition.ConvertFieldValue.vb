@@ -60,10 +60,10 @@ Partial Public Class FieldDefinition
 
                 End Select
 
-            ' The invariant culture is tried first with NumberStyles.Any, so a comma counts as a
-            ' thousands separator there: "1,5" becomes 15. Text the invariant culture rejects,
-            ' such as "1.234,5", falls through to the list culture, which for a German locale
-            ' gives 1234.5.
+            ' The invariant culture is tried first without group separators, so "1,5" is not read
+            ' as 15 there. Text the invariant culture rejects, such as "1.234,5", falls through to
+            ' the list culture, which for a German locale gives 1234.5, and then to the invariant
+            ' culture with group separators.
             Case ResourceStrings.NumberFieldType(), ResourceStrings.CurrencyFieldType(), ResourceStrings.IntegerFieldType()
                 typeFlag = "I"c
                 Dim x As Double = 0.0
@@ -78,10 +78,9 @@ Partial Public Class FieldDefinition
                 value = value.Trim().TrimEnd("%"c)
 
                 ' First, try with Invariant Culture
-                If Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, x) Then
+                If Double.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, x) Then
                     If IsDependentLookup Then
-                        ' Only the invariant branch divides dependent lookups by 100, so "50" is
-                        ' stored as 0.5. A value parsed by the list culture is not divided.
+                        ' Dependent lookups are divided by 100, so "50" is stored as 0.5.
                         x /= 100
                     End If
                     value = x.ToString(CultureInfo.InvariantCulture)
@@ -90,11 +89,11 @@ Partial Public Class FieldDefinition
                     ' Now, try with the list's culture format
                 Else
                     Dim culture = New CultureInfo(ListContext.LocaleId, False)
-                    If Double.TryParse(value, NumberStyles.Any, culture.NumberFormat, x) Then
-                        ' The list-culture result is written back in that same culture, e.g.
-                        ' 1234.5 as "1234,5" for a German locale. The invariant branch writes
-                        ' invariant text.
-                        value = x.ToString(culture)
+                    If Double.TryParse(value, NumberStyles.Any, culture.NumberFormat, x) OrElse Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, x) Then
+                        ' The list-culture result is written as invariant text too, e.g. 1234.5
+                        ' as "1234.5" for a German locale.
+                        If IsDependentLookup Then x /= 100
+                        value = x.ToString(CultureInfo.InvariantCulture)
                         convertedValue = value
                     Else
                         Dim s = value
@@ -617,9 +616,9 @@ Partial Public Class FieldDefinition
                         Dim longitudeText = coordinates(1)
                         Dim latitude As Double = -1
                         Dim longitude As Double = -1
-                        ' Double.TryParse here uses the current culture.
-                        Dim isLatitude = Double.TryParse(latitudeText, latitude)
-                        Dim isLongitude = Double.TryParse(longitudeText, longitude)
+                        ' Both parts are parsed with the invariant culture.
+                        Dim isLatitude = Double.TryParse(latitudeText, NumberStyles.Float, CultureInfo.InvariantCulture, latitude)
+                        Dim isLongitude = Double.TryParse(longitudeText, NumberStyles.Float, CultureInfo.InvariantCulture, longitude)
 
                         ' Latitude must lie within -90 to 90 and longitude within -180 to 180. On
                         ' a range error value keeps the input text and only message is set.
