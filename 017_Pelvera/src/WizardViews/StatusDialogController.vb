@@ -40,12 +40,13 @@ Namespace WizardViews
                 ' This blocks until the task finishes and the dialog closes. The dialog is then
                 ' disposed, so each Run gets a new one.
                 _statusDialog.ShowStatus(sender, key, args)
+            Catch ex As Exception
+                Throw
+            Finally
                 If (Not (_statusDialog) Is Nothing) Then
                     _statusDialog.Dispose()
                     _statusDialog = Nothing
                 End If
-            Catch ex As Exception
-                Throw
             End Try
         End Sub
 
