@@ -75,15 +75,15 @@ Namespace SiteManagement
 
                     Dim optionsBuilder As New StringBuilder()
 
-                    ' A null or empty folderUrl targets the list root. Any other value is placed
-                    ' between the option fragments as it stands, without encoding.
+                    ' A null or empty folderUrl targets the list root. Any other value is encoded
+                    ' and placed between the option fragments.
                     If String.IsNullOrEmpty(folderUrl) Then
 
                         optionsBuilder.Append(ResourceStrings.RootFolderOptionXml())
 
                     Else
 
-                        optionsBuilder.Append(ResourceStrings.FolderOptionStart() & folderUrl & ResourceStrings.FolderOptionEnd())
+                        optionsBuilder.Append(ResourceStrings.FolderOptionStart() & HttpUtility.HtmlEncode(folderUrl) & ResourceStrings.FolderOptionEnd())
 
                     End If
 
@@ -295,7 +295,7 @@ Namespace SiteManagement
 
                     Else
 
-                        optionsBuilder.Append(ResourceStrings.FolderOptionStart() & folderUrl & ResourceStrings.FolderOptionEnd())
+                        optionsBuilder.Append(ResourceStrings.FolderOptionStart() & HttpUtility.HtmlEncode(folderUrl) & ResourceStrings.FolderOptionEnd())
 
                     End If
 
