@@ -209,7 +209,7 @@ Namespace SiteManagement
                         ' Removes one leading and one trailing separator, two characters each, so
                         ' only inner separators remain to be turned into list separators.
                         If value.Trim.StartsWith(ResourceStrings.ValueSeparator) Then
-                            value = value.Substring(2)
+                            value = value.TrimStart().Substring(2)
                         End If
                         If value.Trim.EndsWith(ResourceStrings.ValueSeparator) Then
                             value = value.Remove(value.LastIndexOf(ResourceStrings.ValueSeparator), 2)
