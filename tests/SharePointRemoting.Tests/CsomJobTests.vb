@@ -155,4 +155,18 @@ Public Class CsomJobTests
         Assert.Equal(content, SPUtility.ToByteArray(New MemoryStream(content)))
     End Sub
 
+    <Fact>
+    Public Sub UpdateSchema_OfAFieldCopiedFromAnotherList_CarriesTheSourceFieldsSettings()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim source As SPField = web.Lists(CsomSite.ListTitle).Fields("Title")
+        Dim target As SPField = web.Lists(CsomSite.LibraryTitle).Fields("Title")
+
+        Dim schema As Schema.FieldCreateSchema = target.GetUpdateSchema(source, RequestManagement.RemoteObjectCopyType.Equivalent)
+
+        Assert.NotNull(schema)
+        Assert.Equal("Title", schema.Name)
+        Assert.Equal(source.DisplayName, schema.DisplayName)
+        Assert.Equal(source.Type, schema.Type)
+    End Sub
+
 End Class
