@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Net
+Imports Microsoft.SharePoint.Client
 Imports Pelvera.SharePoint.Remoting
 Imports Xunit
 
@@ -74,6 +76,97 @@ Public Class CsomJobTests
         Dim again As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
         Dim stored As SPFile = again.Lists(CsomSite.ListTitle).Root.Files.Cast(Of SPFile)().Single(Function(f) CInt(f("ID")) = itemId)
         Assert.Equal("Approve budget", CStr(stored("Title")))
+    End Sub
+
+    <Fact>
+    Public Sub UpdatedDateField_GivenTextThatIsNoDate_IsNotWritten()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+        Dim entry As SPFile = tasks.Root.Files.Cast(Of SPFile)().Single(Function(e) CStr(e("Title")) = "Prepare budget")
+        Dim itemId As Integer = CInt(entry("ID"))
+        Dim item As SPListItem = tasks.GetFastItem(entry.Name, entry.Url, itemId)
+        item.SetMetadataValue("DueDate", "next week")
+        item.SetDateTimeList("DueDate", DateTimeKind.Local)
+        Assert.True(item.UpdateMetadata())
+
+        Dim again As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim stored As SPFile = again.Lists(CsomSite.ListTitle).Root.Files.Cast(Of SPFile)().Single(Function(f) CInt(f("ID")) = itemId)
+        Assert.Null(stored("DueDate"))
+    End Sub
+
+    <Fact>
+    Public Sub Item_IsFoundByADisplayFormUrlWithFurtherParameters()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+        Dim url As String = tasks.AbsoluteUrl.TrimEnd("/"c) & "/DispForm.aspx?ID=1&Source=" & Uri.EscapeDataString(tasks.AbsoluteUrl)
+
+        Dim item As SPListItem = web.GetItem(url)
+
+        Assert.NotNull(item)
+        Assert.Equal(1, item.ID)
+    End Sub
+
+    <Fact>
+    Public Sub CustomListFolder_ReachedByItsAddress_ListsTheItems()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+
+        Dim folder As SPFolder = tasks.GetFolder(web.Url & "/Lists/Tasks")
+
+        Assert.Equal("/sites/test/Lists/Tasks", folder.RelativeUrl)
+        Assert.Equal(2, folder.Files.Count)
+    End Sub
+
+    <Fact>
+    Public Sub OverwriteCheckIn_KeepsTheVersionHistory()
+        Using context As New ClientContext(_site.SiteUrl)
+            context.Credentials = New NetworkCredential(CsomSite.Login, CsomSite.Password, CsomSite.Domain)
+            Dim drafts As List = context.Web.Lists.Add(New ListCreationInformation With {.Title = "Drafts", .TemplateType = 101})
+            drafts.EnableVersioning = True
+            drafts.Update()
+            context.ExecuteQuery()
+            drafts.RootFolder.Files.Add(New FileCreationInformation With {.Url = "plan.txt", .Content = Text.Encoding.UTF8.GetBytes("first draft"), .Overwrite = True})
+            context.ExecuteQuery()
+        End Using
+        Dim before As Integer = VersionCount("/sites/test/Drafts/plan.txt")
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim plan As SPFile = web.Lists("Drafts").Root.Files.Cast(Of SPFile)().Single(Function(f) f.Name = "plan.txt")
+
+        Assert.True(plan.CheckOut())
+        Assert.True(plan.OverwriteCheckIn("same version"))
+
+        Assert.Equal(before, VersionCount("/sites/test/Drafts/plan.txt"))
+    End Sub
+
+    Private Function VersionCount(ByVal serverRelativeUrl As String) As Integer
+        Using context As New ClientContext(_site.SiteUrl)
+            context.Credentials = New NetworkCredential(CsomSite.Login, CsomSite.Password, CsomSite.Domain)
+            Dim versions As FileVersionCollection = context.Web.GetFileByServerRelativeUrl(serverRelativeUrl).Versions
+            context.Load(versions)
+            context.ExecuteQuery()
+            Return versions.Count
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ToByteArray_ReturnsExactlyTheStreamsBytes()
+        Dim content As Byte() = Enumerable.Range(0, 2500).Select(Function(i) CByte(i Mod 251)).ToArray()
+
+        Assert.Equal(content, SPUtility.ToByteArray(New MemoryStream(content)))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateSchema_OfAFieldCopiedFromAnotherList_CarriesTheSourceFieldsSettings()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim source As SPField = web.Lists(CsomSite.ListTitle).Fields("Title")
+        Dim target As SPField = web.Lists(CsomSite.LibraryTitle).Fields("Title")
+
+        Dim schema As Schema.FieldCreateSchema = target.GetUpdateSchema(source, RequestManagement.RemoteObjectCopyType.Equivalent)
+
+        Assert.NotNull(schema)
+        Assert.Equal("Title", schema.Name)
+        Assert.Equal(source.DisplayName, schema.DisplayName)
+        Assert.Equal(source.Type, schema.Type)
     End Sub
 
 End Class

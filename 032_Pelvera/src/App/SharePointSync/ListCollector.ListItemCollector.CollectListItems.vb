@@ -58,7 +58,7 @@ Namespace App.SharePointSync
                                 ' element, the URL element and the closing tag are all rebuilt
                                 ' here before the next request is sent.
                                 Me._rootElement.InnerXml = agoLimitCondition
-                                Me._rootElement.InnerXml = Me._rootElement.InnerXml & $"{UrlStartTag()}{Me._currentUrl}{UrlEndTag()}{Me._closingTag}"
+                                Me._rootElement.InnerXml = Me._rootElement.InnerXml & $"{UrlStartTag()}{System.Security.SecurityElement.Escape(Me._currentUrl)}{UrlEndTag()}{Me._closingTag}"
                                 ' True means the server returned a paging token, so another page
                                 ' follows. This flag drives the resume below and HasMoreDataExist.
                                 _isCollecting = True
@@ -77,6 +77,7 @@ Namespace App.SharePointSync
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName(), CollectErrorLocation(), ex.Message)
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName(), CollectErrorLocation(), $"{LogDetailPrefix()}{Me._errorBatchIndex}{LogPositionSuffix()}")
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName(), CollectErrorLocation(), $"{LogDetailPrefix()}{Me._rootElement.InnerXml}{LogXmlSuffix()}")
+                            Throw
                         End Try
 
                         If _batchCount = _batchIndex Then

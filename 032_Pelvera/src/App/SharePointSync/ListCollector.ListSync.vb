@@ -56,7 +56,7 @@ Partial Public Class ListCollector
             End If
 
         Catch soapEx As Web.Services.Protocols.SoapException
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_LIST, New String() {soapEx.Message, soapEx.Detail.InnerText})
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_LIST, New String() {soapEx.Message, If(soapEx.Detail Is Nothing, String.Empty, soapEx.Detail.InnerText)})
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_LIST, ex.Message)
@@ -346,6 +346,7 @@ Partial Public Class ListCollector
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(DESConstants.WriteLogCategoryException, DESConstants.TargetManagement_ERR_COLLECT_VERSION_ERROR, New Object() {ex.Message, target.Url, target.RelativeUrl, target.ServerRelativeUrl, target.ItemID})
+            Throw New SiteManagement.CollectionException(DESConstants.TargetManagement_ERR_COLLECT_VERSION_ERROR, ex)
 
         Finally
             If Not versions Is Nothing Then
@@ -354,8 +355,8 @@ Partial Public Class ListCollector
             End If
         End Try
 
-        ' This phase runs only when the fetch returned a node. A non-SOAP failure above leaves
-        ' node as Nothing, so the method ends without reporting anything and without throwing.
+        ' This phase runs only when the fetch returned a node. A failure above is rethrown as
+        ' CollectionException, so it never reaches this point.
         Try
             If Not node Is Nothing Then
 
@@ -389,6 +390,7 @@ Partial Public Class ListCollector
                     enumertor = elVersions.GetEnumerator
                     Do While enumertor.MoveNext
                         elVersion = CType(enumertor.Current, Xml.XmlElement)
+                        format = Nothing
 
                         Try
                             If elVersion.HasAttribute(DESConstants.EF_ATTRIBUTE_FILEREF) Then

@@ -125,6 +125,7 @@ Partial Public Class SPWeb
         Else
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "CreateFailedWebparts", "Retry Webparts Failed", PartDetails)
         End If
+        wService.Dispose()
     End Function
 
 #Region "#Public Methods"
@@ -173,7 +174,7 @@ Partial Public Class SPWeb
             ' FailedWebparts is replaced before any remote call, so callers get an empty list
             ' rather than Nothing even when the whole migration fails.
             FailedWebparts = New List(Of WebpartDetails)
-            Dim zoneDetailsList As List(Of WebPartZoneDetails) = New List(Of WebPartZoneDetails)
+            Dim zoneDetailsList As List(Of WebPartZoneDetails) = Nothing
             Try
                 sourcewebservices = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService
                 sourcewebservices.Url = HttpRequestManager.GetManagementUrl(sourceweb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
@@ -203,7 +204,8 @@ Partial Public Class SPWeb
                         If webpartnode.NamespaceURI.Equals("http://schemas.microsoft.com/WebPart/v3", StringComparison.InvariantCultureIgnoreCase) Or webpartnode.NamespaceURI.Equals("http://microsoft.com/sharepoint/webpartpages", StringComparison.InvariantCultureIgnoreCase) Then
                             If zoneDetailsList Is Nothing Then
                                 zoneDetailsList = GetWebPartZoneDetails(sourceweb, sourceFileUrl)
-                            Else
+                            End If
+                            If zoneDetailsList IsNot Nothing Then
                                 Dim zoneIds As IEnumerable(Of String) = zoneDetailsList.Where(Function(s) s.WebPartID.ToString().Contains(webpartId)).[Select](Function(s) s.ZoneID)
                                 If Not zoneIds Is Nothing AndAlso zoneIds.Count > 0 Then
                                     webpartname = zoneIds.First()
@@ -306,10 +308,10 @@ Partial Public Class SPWeb
                             Else
                                 ' The failed record keeps the zone and the rewritten XML, which is
                                 ' what CreateFailedWebparts needs for the retry. Title here is
-                                ' this web's title. status is set back to True so the next part
+                                ' the part's name. status is set back to True so the next part
                                 ' starts clean.
                                 webpartdetail = New WebpartDetails
-                                webpartdetail.Title = Title
+                                webpartdetail.Title = webpartname
                                 If (Not zoneDetailsList Is Nothing) Then
                                     For Each zonedetail In zoneDetailsList
                                         If String.Equals(zonedetail.WebPartID.ToString(), webpartId) Then
@@ -320,16 +322,16 @@ Partial Public Class SPWeb
                                 End If
                                 webpartdetail.Xml = webpartxmldoc.OuterXml()
                                 FailedWebparts.Add(webpartdetail)
-                                errorText = errorText + "[" + webpartname + "] Webpart could not be created" & "\n"
+                                errorText = errorText + "[" + webpartname + "] Webpart could not be created" & vbNewLine
                                 status = True
                             End If
                         Catch ex As SoapException
                             ' A SOAP fault raised while adding the part is handled like a False
                             ' status: the part is logged and queued with its XML.
-                            errorText = errorText + ex.Detail.InnerText + "\n"
+                            errorText = errorText + ex.Detail.InnerText + vbNewLine
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPweb", "CreateWebPart-e4", ex.Detail.InnerText + webpartname + webpartxmldoc.OuterXml)
                             webpartdetail = New WebpartDetails
-                            webpartdetail.Title = Title
+                            webpartdetail.Title = webpartname
                             If (Not zoneDetailsList Is Nothing) Then
                                 For Each zonedetail In zoneDetailsList
                                     If String.Equals(zonedetail.WebPartID.ToString(), webpartId) Then
@@ -340,15 +342,15 @@ Partial Public Class SPWeb
                             End If
                             webpartdetail.Xml = webpartxmldoc.OuterXml()
                             FailedWebparts.Add(webpartdetail)
-                            errorText = errorText + "[" + webpartname + "] Webpart could not be created" & "\n"
+                            errorText = errorText + "[" + webpartname + "] Webpart could not be created" & vbNewLine
                             status = True
                         End Try
                     Catch ex As SoapException
                         ' A fault raised before the XML is built queues a record with zone details
                         ' only.
-                        errorText = errorText + ex.Detail.InnerText + "\n"
+                        errorText = errorText + ex.Detail.InnerText + vbNewLine
                         Dim webpartdetail1 = New WebpartDetails
-                        webpartdetail1.Title = Title
+                        webpartdetail1.Title = webpartname
                         If (Not zoneDetailsList Is Nothing) Then
                             For Each zonedetail In zoneDetailsList
                                 If Object.Equals(zonedetail.WebPartID.ToString(), webpartnode.Attributes("ID").Value) Then
@@ -359,7 +361,7 @@ Partial Public Class SPWeb
                         End If
                         FailedWebparts.Add(webpartdetail1)
                     Catch ex As Exception
-                        errorText = errorText + ex.Message + "\n"
+                        errorText = errorText + ex.Message + vbNewLine
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "MigrateDefaultPageWebParts-2", ex.Message + webpartname)
                     Finally
                         ' Both list references are cleared after each part, so a lookup from one
@@ -407,7 +409,7 @@ Partial Public Class SPWeb
                 For Each node As XmlNode In doc.ChildNodes
                     Try
                         Dim webpartId As String = node.Attributes("ID").Value
-                        Dim webpartTitle As String = node.Attributes("Title").InnerText
+                        Dim webpartTitle As String = If(node.Attributes("Title") IsNot Nothing, node.Attributes("Title").InnerText, If(node("Title") IsNot Nothing, node("Title").InnerText, String.Empty))
                         ws.DeleteWebPart(pageUrl, New Guid(webpartId), WebPartPagesManagement.Storage.Shared)
                     Catch ex As Exception
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "DeleteAllWebPartsInPage-SOAP -inner", ex.Message, pageUrl)

@@ -82,14 +82,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ElseIf dateTimeList.ContainsKey(propNames) Then
                                 Dim regionalSetting As New System.Globalization.CultureInfo(targetList.Locale)
                                 Dim val As DateTime = DateTime.Now
-                                ' Dates are parsed in the list's locale. If parsing fails,
-                                ' TryParse sets val to DateTime.MinValue rather than keeping Now.
-                                DateTime.TryParse(propValues(propNames), regionalSetting, System.Globalization.DateTimeStyles.None, val)
+                                ' Dates are parsed in the list's locale. If parsing fails, the
+                                ' field is not written.
+                                Dim isDateParsed As Boolean = DateTime.TryParse(propValues(propNames), regionalSetting, System.Globalization.DateTimeStyles.None, val)
                                 ' The ticks are kept and only the kind from dateTimeList is
                                 ' attached, so no time conversion happens. For example, a parsed
                                 ' 10:00 stays 10:00, now marked Utc.
                                 val = New DateTime(val.Ticks, dateTimeList(propNames))
-                                item(propNames) = val
+                                If isDateParsed Then item(propNames) = val
                             Else
                                 item(propNames) = propValues(propNames)
                             End If
@@ -125,7 +125,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                     refUrl = item("FileRef").ToString()
                     If (Not item.FieldValues.TryGetValue("Title", title)) Then
-                        If item.FieldValues.TryGetValue("LinkTitle", title) Then
+                        If Not item.FieldValues.TryGetValue("LinkTitle", title) Then
                             item.FieldValues.TryGetValue("LinkTitleNoMenu", title)
                         End If
                     End If
@@ -357,6 +357,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         oList.Update()
                         context.ExecuteQuery()
                     End Using
+                    Return True
                 Else
                     Return False
                 End If
@@ -379,6 +380,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         libList.Update()
                         context.ExecuteQuery()
                     End Using
+                    Return True
                 Else
                     Return False
                 End If
@@ -391,7 +393,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' enableContentType keeps its incoming value if the query fails. The error is logged with
         ''' the list id.
         ''' </summary>
-        Friend Sub LoadListProperties(ByVal siteWeb As SPWeb, ByVal listId As Guid, ByRef enableContentType As Boolean, ByVal onQuickLaunch As Boolean)
+        Friend Sub LoadListProperties(ByVal siteWeb As SPWeb, ByVal listId As Guid, ByRef enableContentType As Boolean, ByRef onQuickLaunch As Boolean)
             Using context As ClientContext = siteWeb.RequestManager.CreateClientContext(siteWeb.Url)
                 Dim cList As List = context.Web.Lists.GetById(listId)
                 context.Load(cList, Function(l) l.ContentTypesEnabled, Function(l) l.OnQuickLaunch)

@@ -45,13 +45,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         clientContext.ExecuteQuery()
                     Catch ex As Net.WebException
                         ' A second attempt is made only for a 403 under the federated provider,
-                        ' after the manager refreshes its context. If the retry fails, the
-                        ' exception goes to the outer Catch and the method returns False.
-                        If CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso Me.m_HttpRequestManager.Provider = StsProvider.Federated Then
+                        ' after the manager refreshes its context. Other web errors, and a failed
+                        ' retry, go to the outer Catch and the method returns False.
+                        If ex.Response IsNot Nothing AndAlso CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso Me.m_HttpRequestManager.Provider = StsProvider.Federated Then
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", "Retry", DateTime.Now)
                             Me.m_HttpRequestManager.RefreshContext()
                             clientContext.Load(rawfile)
                             clientContext.ExecuteQuery()
+                        Else
+                            Throw
                         End If
 
                     End Try
@@ -79,6 +81,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", ex.Message, docUrl)
                     Return False
+                Finally
+                    If stream IsNot Nothing Then stream.Dispose()
                 End Try
             End Using
 
@@ -119,6 +123,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", ex.Message, docUrl)
             Finally
+                If stream IsNot Nothing Then stream.Dispose()
 
                 If (clientContext IsNot Nothing) Then
                     clientContext.Dispose()
@@ -193,13 +198,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End If
             Catch ex As Net.WebException
                 If Not ex.Response Is Nothing Then
-                    Dim resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
-
+                    Dim errString As String
                     ' The response body usually holds the server's own error text. It becomes the
                     ' message when it is not empty.
-                    Dim respStream As Stream = resp.GetResponseStream()
-                    Dim myReader As StreamReader = New StreamReader(respStream)
-                    Dim errString As String = myReader.ReadToEnd()
+                    Using resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
+                        Using myReader As StreamReader = New StreamReader(resp.GetResponseStream())
+                            errString = myReader.ReadToEnd()
+                        End Using
+                    End Using
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-web ex", siteUrl, docurl, ex.Message)
 
                     If String.IsNullOrEmpty(errString) = True Then
@@ -388,10 +394,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Net.WebException
                 error1 = ex.Message
                 If Not ex.Response Is Nothing Then
-                    Dim resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
-                    Dim respStream As Stream = resp.GetResponseStream()
-                    Dim myReader As StreamReader = New StreamReader(respStream)
-                    Dim errString As String = myReader.ReadToEnd()
+                    Dim errString As String
+                    Using resp As HttpWebResponse = CType(ex.Response, HttpWebResponse)
+                        Using myReader As StreamReader = New StreamReader(resp.GetResponseStream())
+                            errString = myReader.ReadToEnd()
+                        End Using
+                    End Using
                     ' An empty response body leaves ex.Message as the error text.
                     If String.IsNullOrEmpty(errString) = False Then
                         error1 = errString

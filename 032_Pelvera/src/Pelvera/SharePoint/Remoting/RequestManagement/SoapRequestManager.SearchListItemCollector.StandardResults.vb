@@ -37,6 +37,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             isMatch = searchResult.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException")
                             If isMatch Then
                                 Me.EpQHT.SearchQuery.ErrorMessage = "Property doesn't exist or is used in a manner inconsistent with schema settings."
+                                Me._retryCount = 0
                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                             Else
 
@@ -77,9 +78,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' Reached once six retries have been used. ael counts these 2
                                 ' minute pauses and vedGhZ grows by 100 per pause, so after three
-                                ' pauses it is 300 higher. Below 5, aem is called again; above 5,
-                                ' the wait is released. At exactly 5 neither branch returns, so
-                                ' _retryCount is reset and this reply is parsed below.
+                                ' pauses it is 300 higher. Below 5, aem is called again; from 5
+                                ' on, the wait is released.
                                 isMatch = Me._retryCount > 5
                                 If isMatch Then
                                     Me._retryCount = 0
@@ -94,7 +94,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         Return
                                     End If
 
-                                    isMatch = Me.ael > 5
+                                    isMatch = Me.ael >= 5
                                     If isMatch Then
                                         Me.aei.[Set]()
                                         Return
@@ -111,6 +111,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     isMatch = (Me._retryCount = 0)
                     If isMatch Then
                         Try
+                            Me.aej = Nothing
                             Me.ctTJP = New System.Xml.XmlDocument()
                             Me.ctTJP.XmlResolver = Nothing
                             Me.ctTJP.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
@@ -149,6 +150,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' Each Properties element is one hit, and each hit is passed to
                             ' OnCollect.
                             For index As Integer = 0 To (Me.aej.Count - 1)
+                                title = String.Empty : path = String.Empty : contentClass = String.Empty
+                                created = DateTime.MinValue : modified = DateTime.MinValue
                                 Try
                                     propertiesElement = CType(Me.aej.Item(index), System.Xml.XmlElement)
 
