@@ -91,7 +91,8 @@ Public Class QuickUpdateChainTests
                                     Field(Of Button)(picker, "OK_Button").PerformClick()
                                 ElseIf state = 1 AndAlso values IsNot Nothing Then
                                     Dim combo As ComboBox = Field(Of ComboBox)(values, "FieldNameComboBox")
-                                    If combo.Items.Count = 0 AndAlso ticks < 50 Then
+                                    ' The fields are loaded on the status dialog's worker: wait until it has closed.
+                                    If (combo.Items.Count = 0 OrElse Application.OpenForms.OfType(Of Pelvera.Windows.Application.UI.ProcessStatusDialog)().Any()) AndAlso ticks < 50 Then
                                         ticks += 1
                                         Return
                                     End If

@@ -111,7 +111,8 @@ Public Class QuickUpdateWizardTests
                                                  Dim find = Function(name As String) CType(GetType(MetadataOptionsDialog).GetProperty(name, flags).GetValue(values), Control)
                                                  Dim combo As ComboBox = DirectCast(find("FieldNameComboBox"), ComboBox)
                                                  ticks += 1
-                                                 If combo.Items.Count = 0 AndAlso ticks < 50 Then Return
+                                                 ' The fields are loaded on the status dialog's worker: wait until it has closed.
+                                                 If (combo.Items.Count = 0 OrElse Application.OpenForms.OfType(Of Pelvera.Windows.Application.UI.ProcessStatusDialog)().Any()) AndAlso ticks < 50 Then Return
                                                  state = 2
                                                  combo.SelectedItem = combo.Items.Cast(Of Object)().First(Function(item) item.ToString() = "Modified By")
                                                  find("ValueTextBox").Text = "TEST\admin"
