@@ -1,8 +1,9 @@
 ' What RuleEditorForm (SharePointConnection; the other version's rule editor, twin of the built ImportConditionDialog)
 ' reads and no file holds. Its operator and range texts and filter tokens (FilterConstants, UserInterfaceConstants) are
 ' placeholders, their own names (the bracket check counts the same tokens the bracket buttons insert, so it holds for
-' any values); the file-system fields it offers are an enum whose names it shows (FileSystemFields.X.ToString); the
-' task mode it tells apart (DocKITMode.MigrateUsers) is the task type its twin compares with (NODEFILTERTASK).
+' any values); the file-system fields it tells apart (FileSystemFields.X.ToString, compared with the chosen field's
+' name, SelectedFieldName) are the names of the fields it offers (Initialize); the task mode it tells apart
+' (DocKITMode.MigrateUsers) is the task type its twin compares with (NODEFILTERTASK).
 Namespace SharePointConnection
 
     Friend NotInheritable Class FilterConstants
@@ -49,25 +50,27 @@ Namespace SharePointConnection
         Friend Const Yesterday As String = NameOf(Yesterday)
     End Class
 
-    Friend Enum FileSystemFields
-        ApprovalStatus
-        Author
-        CheckoutToUsername
-        Comments
-        ContentType
-        DateCreated
-        DocType
-        DocumentSize
-        EffectiveDate
-        ExpirationDate
-        HasIncomingLinks
-        HasOutgoingLinks
-        IsArchiveVersion
-        LastModified
-        ListItemAttachments
-        Size
-        Version
-    End Enum
+    Friend NotInheritable Class FileSystemFields
+        Private Sub New()
+        End Sub
+        Friend Const ApprovalStatus As String = "Approval Status"
+        Friend Const Author As String = "Author"
+        Friend Const CheckoutToUsername As String = "Checked Out To"
+        Friend Const Comments As String = "Comments"
+        Friend Const ContentType As String = "Content Type"
+        Friend Const DateCreated As String = "Date Created"
+        Friend Const DocType As String = "DocType"
+        Friend Const DocumentSize As String = "Document Size"
+        Friend Const EffectiveDate As String = "Effective Date"
+        Friend Const ExpirationDate As String = "Expiration Date"
+        Friend Const HasIncomingLinks As String = "Has Incoming Links"
+        Friend Const HasOutgoingLinks As String = "Has Outgoing Links"
+        Friend Const IsArchiveVersion As String = "Is Archive Version"
+        Friend Const LastModified As String = "Date Last Modified"
+        Friend Const ListItemAttachments As String = "List Item Attachments"
+        Friend Const Size As String = "File Size"
+        Friend Const Version As String = "Version"
+    End Class
 
     Friend NotInheritable Class DocKITMode
         Private Sub New()
