@@ -228,4 +228,55 @@ Public Class ImportWizardPagesTests
         Assert.Equal("Name LIKE '%report%'", task.Rule.Rules.Rules()(0))
     End Sub
 
+    ''' <summary>
+    ''' Job 6, filters and rules: with rules applied, the rule page's file Conditions… opens the rule editor; a date field
+    ''' gets the date picker and Between, a rule on a date added and OK put it into the page's list and the task's file rules.
+    ''' </summary>
+    <Fact>
+    Public Sub RuleEditorAddsADateRuleToThePage()
+        Dim task As New ImportModel.ContentSource("", TaskTypes.MigrationTask)
+        Dim page As New App.Filters.AdvancedFilterPage()
+        Dim navigator As New PageNavigator(task, page, New App.Filters.SettingsPage(task))
+        Dim datePicked As Boolean = False
+        Dim betweenOffered As Boolean = False
+        Dim driven As Boolean = False
+        Using host As Form = ShowWizard(navigator)
+            Field(Of RadioButton)(page, "ApplyRadioButton").Checked = True
+            Using answer As New Timer() With {.Interval = 100}
+                AddHandler answer.Tick,
+                    Sub()
+                        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                            If TypeOf open Is SharePointConnection.RuleEditorForm AndAlso Not driven Then
+                                driven = True
+                                Dim fields As ComboBox = Field(Of ComboBox)(open, "FieldCombo")
+                                Dim operators As ComboBox = Field(Of ComboBox)(open, "OperatorCombo")
+                                Dim value As DateTimePicker = Field(Of DateTimePicker)(open, "ValueDate")
+                                fields.SelectedItem = fields.Items.Cast(Of Object)().First(Function(item) item.ToString().StartsWith("Effective Date "))
+                                GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(fields, New Object() {EventArgs.Empty})
+                                datePicked = value.Visible AndAlso Not Field(Of TextBox)(open, "ValueText").Visible
+                                betweenOffered = operators.Items.Contains(SharePointConnection.FilterConstants.Between)
+                                operators.SelectedItem = SharePointConnection.FilterConstants.Greater
+                                value.Value = New DateTime(2026, 1, 31)
+                                Field(Of Button)(open, "AndToFilterButton").PerformClick()
+                                Field(Of Button)(open, "OKButton").PerformClick()
+                            ElseIf open.GetType().Name = "MessageBoxForm" OrElse TypeOf open Is SharePointConnection.RuleEditorForm Then
+                                open.Close()
+                            End If
+                        Next
+                    End Sub
+                answer.Start()
+                Field(Of Button)(page, "FileCondition").PerformClick()
+            End Using
+            Assert.True(datePicked)
+            Assert.True(betweenOffered)
+            Dim fileRules As ListBox = Field(Of ListBox)(page, "FileRuleListBox")
+            Assert.Equal(1, fileRules.Items.Count)
+            Assert.Contains("Effective Date", fileRules.Items(0).ToString())
+        End Using
+
+        Dim rule As String = Assert.Single(task.Rule.Rules.Rules())
+        Assert.Contains("Effective Date", rule)
+        Assert.Contains("01/31/2026", rule)
+    End Sub
+
 End Class
