@@ -48,6 +48,7 @@ Partial Public Class SPWeb
 
     Private _requestManager As HttpRequestManager
     Private _spSiteUserGroup As UserGroupDataTable
+    Private _listsExportRule As String
 
 #End Region
 
@@ -112,6 +113,7 @@ Partial Public Class SPWeb
                 ' request on every read.
                 If _lists Is Nothing OrElse _lists.Count = 0 Then
                     _lists = New SPListCollection(Me)
+                    _listsExportRule = Nothing
                     _requestManager.SendRequest(RequestType.CollectListWithXmlResult, _lists, False, "")
                 End If
             Catch ex As Exception
@@ -127,6 +129,7 @@ Partial Public Class SPWeb
             ' never refreshed here. GetListbyTitle reads the same path.
             If IsLocalCachingRequired AndAlso Not System.IO.File.Exists(String.Format("{0}\{1}.XML", LocalCachingPath, ID.ToString())) Then
                 _lists = New SPListCollection(Me)
+                _listsExportRule = Nothing
                 _requestManager.SendRequest(RequestType.CollectListAndCache, _lists, False, String.Format("{0}\{1}.XML", LocalCachingPath, ID.ToString()))
             End If
         Catch ex As Exception
@@ -218,14 +221,15 @@ Partial Public Class SPWeb
     End Function
 
     ''' <summary>
-    ''' Shares _lists with Lists. If lists were already loaded, by Lists or by an earlier call with
-    ''' another rule, exportRule is ignored and the cached collection is returned.
+    ''' Shares _lists with Lists. The cached collection is returned only when it was loaded by an
+    ''' earlier call with the same rule; otherwise the lists are requested again for exportRule.
     ''' </summary>
     Default Public ReadOnly Property GetFilteredListCollection(ByVal exportRule As String) As SPListCollection
         Get
             Try
-                If _lists Is Nothing Then
+                If _lists Is Nothing OrElse Not String.Equals(_listsExportRule, exportRule) Then
                     _lists = New SPListCollection(Me, exportRule)
+                    _listsExportRule = exportRule
                     _requestManager.SendRequest(RequestType.CollectListByExportCondition, _lists, False, "")
                 End If
             Catch ex As Exception
@@ -592,8 +596,8 @@ Partial Public Class SPWeb
             End If
 
         Catch ex As SoapException
-            ' For a SoapException the server's message is carried in Detail, not Message.
-            ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "IsPublishingFeatureActivated-soap", ex.Detail.InnerText)
+            ' For a SoapException the server's message is carried in Detail when present, else in Message.
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "IsPublishingFeatureActivated-soap", If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "IsPublishingFeatureActivated", ex.Message)
         Finally
