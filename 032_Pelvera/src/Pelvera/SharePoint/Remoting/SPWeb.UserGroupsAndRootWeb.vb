@@ -244,11 +244,15 @@ Partial Public Class SPWeb
         Get
             ' Before 2010 no query is made and the field is returned as it is.
             If (Version.Family >= SPVersionFamily.SharePoint2010) Then
-                ' The result is cached on first read. Since a failed query yields an empty list,
-                ' that empty list is also cached and never re-queried.
+                ' The result is cached on first read. A failed query returns an empty list that
+                ' is not cached, so the next read queries again.
                 If Me._roleAssignements Is Nothing Then
-                    Me._roleAssignements = New List(Of Microsoft.SharePoint.Client.RoleAssignment)
-                    Me._roleAssignements = GetAssociatedPermission()
+                    Try
+                        Me._roleAssignements = RequestManager.CSOM.GetWebPermissions(Me)
+                    Catch ex As Exception
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetAssociatedPermissionForweb", "Preparation", ex.Message)
+                        Return New List(Of Microsoft.SharePoint.Client.RoleAssignment)
+                    End Try
                 End If
             End If
             Return Me._roleAssignements
