@@ -206,10 +206,15 @@ Namespace Pelvera.SharePoint.Remoting
                     ' If the service returns Nothing, ChildNodes throws and the Catch returns an
                     ' empty list.
                     For Each listTemplate As XmlNode In listTemplates.ChildNodes
-                        ' Missing attributes keep the value read from the previous node, because
-                        ' these variables live outside the loop. A missing or non-numeric Type on
+                        ' A missing Type keeps the value read from the previous node, because
+                        ' templatetype lives outside the loop; other attributes start empty for
+                        ' each node. A missing or non-numeric Type on
                         ' the first node makes CInt throw, and the outer Catch then ends the whole
                         ' loop, returning only the templates gathered so far.
+                        displayName = String.Empty
+                        internalName = String.Empty
+                        strLibType = String.Empty
+                        strFeatureId = String.Empty
                         If Not (listTemplate.Attributes("Type") Is Nothing) Then
                             templatetype = listTemplate.Attributes("Type").Value
                         End If
@@ -299,7 +304,7 @@ Namespace Pelvera.SharePoint.Remoting
                     Dim RoleAssignemnstDetails As List(Of RoleAssignment) = Me.RoleAssignmentsCSOM
                     Dim userGroupName As String
                     Dim ug As SPUserGroup = Nothing
-                    Dim ctx As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
+                    Using ctx As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
                     ctx.Load(ctx.Web.SiteGroups)
                     ctx.ExecuteQuery()
                     For Each roleassignment As RoleAssignment In RoleAssignemnstDetails
@@ -325,6 +330,7 @@ Namespace Pelvera.SharePoint.Remoting
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteGroupsAvailable", ex.Message, roleassignment.Member.LoginName)
                         End Try
                     Next
+                    End Using
                 End If
             Else
                 Dim objUserGroupWS As Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup = Nothing
@@ -366,9 +372,9 @@ Namespace Pelvera.SharePoint.Remoting
                 If Not (Me.RoleAssignmentsCSOM Is Nothing) Then
                     Dim RoleAssignemnstDetails As List(Of RoleAssignment) = Me.RoleAssignmentsCSOM
                     Using ctx As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
-                        ' These are declared once outside the loop and never cleared. A user whose
-                        ' item has no Name, Notes, EMail or IsSiteAdmin value therefore keeps the
-                        ' previous user's value for that field.
+                        ' These are declared once outside the loop and cleared for each user, so a
+                        ' user whose item has no Name, Notes, EMail or IsSiteAdmin value gets an
+                        ' empty value for that field.
                         Dim name As String
                         Dim loginName As String
                         Dim siteAdmin As Boolean
@@ -378,6 +384,10 @@ Namespace Pelvera.SharePoint.Remoting
                             Try
 
                                 If roleassignment.Member.PrincipalType = PrincipalType.User Then
+                                    name = Nothing
+                                    siteAdmin = False
+                                    notes = Nothing
+                                    email = Nothing
                                     ' The user is looked up by principal Id in the site user
                                     ' information list, so Member.Id must already be available on
                                     ' the role assignment.
