@@ -497,13 +497,13 @@ Namespace Pelvera.SharePoint.Remoting
               _frameState = SPUtility.GetNodeValueAsString("FrameState", _webpartXml.DocumentElement)
               _height = SPUtility.GetNodeValueAsString("Height", _webpartXml.DocumentElement)
               _weight = SPUtility.GetNodeValueAsString("Width", _webpartXml.DocumentElement)
-              _allowRemove = CBool(SPUtility.GetNodeValueAsString("AllowRemove", _webpartXml.DocumentElement))
+              _allowRemove = SPUtility.GetNodeValueAsBoolean("AllowRemove", _webpartXml.DocumentElement)
               _allowZoneChange = SPUtility.GetNodeValueAsBoolean("AllowZoneChange", _webpartXml.DocumentElement)
               _allowMinimize = SPUtility.GetNodeValueAsBoolean("AllowMinimize", _webpartXml.DocumentElement)
-              _allowConnect = SPUtility.GetNodeValueAsBoolean("AllowEdit", _webpartXml.DocumentElement)
-              _allowEdit = SPUtility.GetNodeValueAsBoolean("AllowHide", _webpartXml.DocumentElement)
-              _allowHide = SPUtility.GetNodeValueAsBoolean("AllowEdit", _webpartXml.DocumentElement)
-              _hidden = SPUtility.GetNodeValueAsBoolean("IsVisible", _webpartXml.DocumentElement)
+              _allowConnect = SPUtility.GetNodeValueAsBoolean("AllowConnect", _webpartXml.DocumentElement)
+              _allowEdit = SPUtility.GetNodeValueAsBoolean("AllowEdit", _webpartXml.DocumentElement)
+              _allowHide = SPUtility.GetNodeValueAsBoolean("AllowHide", _webpartXml.DocumentElement)
+              _hidden = Not SPUtility.GetNodeValueAsBoolean("IsVisible", _webpartXml.DocumentElement)
               _helpMode = SPUtility.GetNodeValueAsString("HelpMode", _webpartXml.DocumentElement)
               _connectionID = SPUtility.GetNodeValueAsString("ConnectionID", _webpartXml.DocumentElement)
               _direction = SPUtility.GetNodeValueAsString("Dir", _webpartXml.DocumentElement)
@@ -573,7 +573,7 @@ Namespace Pelvera.SharePoint.Remoting
               End If
           Else
               Dim properyNodes As XmlNodeList = updatedWebpartXml.GetElementsByTagName("properties")
-              If Not String.IsNullOrEmpty(_listID) Then
+              If Not String.IsNullOrEmpty(_listID) AndAlso _listID <> "{}" Then
                   Dim listGuid As New Guid(_listID)
                   If Not Guid.Equals(listGuid, Guid.Empty) Then
                       Dim listObject As SPList = _containingWeb.Lists(listGuid)
@@ -688,7 +688,7 @@ Namespace Pelvera.SharePoint.Remoting
               ' Only the text between the first "<form ...>" and the first "</form" is kept.
               ' Everything outside the form, including the html head, is dropped from the
               ' converted page.
-              contentBody = content.Substring(startFormMatch.Index + startFormMatch.Length, endFormMatch.Index - 1 - (startFormMatch.Index + startFormMatch.Length))
+              contentBody = content.Substring(startFormMatch.Index + startFormMatch.Length, endFormMatch.Index - (startFormMatch.Index + startFormMatch.Length))
               'content is equal to an 'aspx page whose all the contents are surrounded by a html content object with ContentPlaceHolderId='PlaceHolderMain'
               content = pageOtherTags & contentStartTag & contentBody & contentEndTag
 
