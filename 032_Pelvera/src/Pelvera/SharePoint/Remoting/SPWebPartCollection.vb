@@ -8,7 +8,7 @@ Partial Public Class SPWebPartCollection
     Private mwebPartsXMLFromWE As XmlNode
     Private mwebRef As SPWeb
     Private mcurFileUrl As String = String.Empty
-    Private mWebPartZoneCollection As List(Of WebPartZoneDetails)
+    Private mWebPartZoneCollection As New List(Of WebPartZoneDetails)
 #End Region
 
 #Region "Constructor"
