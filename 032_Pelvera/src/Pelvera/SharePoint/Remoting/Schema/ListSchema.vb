@@ -959,7 +959,7 @@ Namespace Pelvera.SharePoint.Remoting.Schema
             Me.Name = _name
             Me.Description = _desc
             Me.OwnerId = _oid
-            Me.OwnerIsUser = True
+            Me.OwnerIsUser = _oiu
         End Sub
 
 #End Region
@@ -999,7 +999,7 @@ Namespace Pelvera.SharePoint.Remoting.Schema
             Me.Name = _name
             Me.Description = _desc
             Me.OwnerId = _oid
-            Me.OwnerIsUser = True
+            Me.OwnerIsUser = _oiu
         End Sub
 
 #End Region
@@ -1115,7 +1115,7 @@ Namespace Pelvera.SharePoint.Remoting.Schema
     End Class
 
     <Serializable()> _
-    Friend Class RoleInfoDescriptor
+    Public Class RoleInfoDescriptor
 
 #Region "Properties"
 
