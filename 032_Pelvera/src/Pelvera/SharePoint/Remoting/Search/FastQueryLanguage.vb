@@ -62,7 +62,7 @@ Namespace Pelvera.SharePoint.Remoting.Search
                 Case SearchResultType.CustomList
                     filterString = "contentclass:STS_ListItem_GenericList"
                 Case SearchResultType.DataConnectionFiles
-                    filterString = "contentclass:STS_List_DocumentLibrary"
+                    filterString = "contentclass:STS_ListItem_DataConnectionLibrary"
                 Case SearchResultType.DataSourceFiles
                     filterString = "contentclass:STS_List_DataConnectionLibrary"
                 Case SearchResultType.Discussions
