@@ -32,7 +32,7 @@ Namespace Pelvera.SharePoint.Remoting.Search
                 If (String.IsNullOrWhiteSpace(_queryString)) Then
                     _xmlString.Append("Select title,path,description,contentclass,author,lastmodifiedtime from scope()")
                 Else
-                    _xmlString.Append("Select title,path,description,contentclass,author,lastmodifiedtime from scope() where (" & _queryString & ")")
+                    _xmlString.Append(System.Security.SecurityElement.Escape("Select title,path,description,contentclass,author,lastmodifiedtime from scope() where (" & _queryString & ")"))
                 End If
                 ' With query text x and ResultType Tasks this yields where (x) AND
                 ' (ContentClass='STS_ListItem_Tasks'). Without query text it yields WHERE
@@ -91,7 +91,7 @@ Namespace Pelvera.SharePoint.Remoting.Search
                 Case SearchResultType.CustomList
                     filterString = "ContentClass='STS_ListItem_GenericList'"
                 Case SearchResultType.DataConnectionFiles
-                    filterString = "ContentClass='STS_ListItem_DocumentLibrary'"
+                    filterString = "ContentClass='STS_ListItem_DataConnectionLibrary'"
                 Case SearchResultType.DataSourceFiles
                     filterString = "ContentClass='STS_List_DataConnectionLibrary'"
                 Case SearchResultType.Discussions

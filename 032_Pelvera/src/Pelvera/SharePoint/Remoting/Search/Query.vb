@@ -117,7 +117,7 @@ Namespace Pelvera.SharePoint.Remoting.Search
                 Return _queryString
             End Get
             Set(ByVal Value As String)
-                ' Stored as given. The builders insert it verbatim, and FullTextSqlQuery treats
+                ' Stored as given. KeywordQuery and FullTextSqlQuery XML-escape it, and FullTextSqlQuery treats
                 ' null or whitespace as no query text.
                 _queryString = Value
             End Set
