@@ -40,9 +40,9 @@ Namespace Pelvera.SharePoint.Remoting.Search
                 _xmlString = New System.Text.StringBuilder
                 _xmlString.Append("<?xml version='1.0' encoding='utf-8' ?>")
                 _xmlString.Append("<QueryPacket xmlns='urn:Microsoft.Search.Query' Revision='1000'><Query domain='QDomain'><SupportedFormats><Format>urn:Microsoft.Search.Response.Document.Document</Format></SupportedFormats><Context>")
-                ' Keyword text goes in as given with type STRING. This style adds no result-type
+                ' Keyword text goes in XML-escaped with type STRING. This style adds no result-type
                 ' filter.
-                _xmlString.Append("<QueryText type='STRING'>" + _queryString + "</QueryText>")
+                _xmlString.Append("<QueryText type='STRING'>" + System.Security.SecurityElement.Escape(_queryString) + "</QueryText>")
                 _xmlString.Append("</Context>")
                 _xmlString.Append("<Range><StartAt>" & _startAt & "</StartAt>")
                 _xmlString.Append("<Count>" & _rowLimit & "</Count></Range>")
