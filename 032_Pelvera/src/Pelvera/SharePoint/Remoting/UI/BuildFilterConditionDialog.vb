@@ -116,8 +116,6 @@ Public Class BuildFilterConditionDialog
 
     Private Sub Ok_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Try
-            ' The caller's list is rebuilt from rowinf on every OK.
-            objExportRules.Clear()
             Dim returnOK = True
             ' With no committed rows and an empty property, nothing is built and the dialog closes
             ' with OK; Query keeps its previous value.
@@ -152,7 +150,7 @@ Public Class BuildFilterConditionDialog
 
 
                             ElseIf (TypeOf ControlPanel.Controls.Item(lstControlCount + 4) Is ComboBox) Then
-                                If (ControlPanel.Controls.Item(lstControlCount + 5).Name.Contains("BooleanValue")) Then
+                                If (ControlPanel.Controls.Item(lstControlCount + 4).Name.Contains("BooleanValue")) Then
                                     objRuleInformation.BooleanValue = CType(ControlPanel.Controls.Item(lstControlCount + 4), ComboBox)
                                     objRuleInformation.DatePicker = CType(ControlPanel.Controls.Item(lstControlCount + 5), DateTimePicker)
                                     objRuleInformation.ModifiedDateValue = CType(ControlPanel.Controls.Item(lstControlCount + 6), ComboBox)
@@ -190,7 +188,7 @@ Public Class BuildFilterConditionDialog
 
                             ElseIf (TypeOf ControlPanel.Controls.Item(4) Is ComboBox) Then
 
-                                If (ControlPanel.Controls.Item(5).Name.Contains("BooleanValue")) Then
+                                If (ControlPanel.Controls.Item(4).Name.Contains("BooleanValue")) Then
                                     objRuleInformation.BooleanValue = CType(ControlPanel.Controls.Item(4), ComboBox)
                                     objRuleInformation.DatePicker = CType(ControlPanel.Controls.Item(5), DateTimePicker)
                                     objRuleInformation.ModifiedDateValue = CType(ControlPanel.Controls.Item(6), ComboBox)
@@ -211,6 +209,8 @@ Public Class BuildFilterConditionDialog
                 End If
 
                 If (returnOK) Then
+                    ' The caller's list is rebuilt from rowinf on every OK.
+                    objExportRules.Clear()
                     Dim i As Integer = 0
                     For Each item As RuleInformation In rowinf
                         If rowinf.Count = 1 Then
@@ -234,6 +234,8 @@ Public Class BuildFilterConditionDialog
 
                     onlyFil.Clear()
                 End If
+            Else
+                objExportRules.Clear()
             End If
 
             If (returnOK) Then
@@ -402,7 +404,7 @@ Public Class BuildFilterConditionDialog
                     objRuleInformation.BooleanValue.Visible = False
 
                 Else
-                    If objRuleInformation.PropertyValue.Text.Equals("Modified") OrElse objRuleInformation.PropertyValue.Text.Equals("Created") OrElse objRuleInformation.PropertyValue.Text.Equals("DateTime") Then
+                    If objRuleInformation.PropertyValue.Text.Equals("Modified") OrElse objRuleInformation.PropertyValue.Text.Equals("Created") OrElse objRuleInformation.FieldType.Text.Equals("DateTime") Then
                         objRuleInformation.ConstantValue.Visible = False
                         objRuleInformation.DatePicker.Visible = True
                         objRuleInformation.ModifiedDateValue.Visible = False
@@ -485,7 +487,7 @@ Public Class BuildFilterConditionDialog
 
                 LoadOperators(myPropertyValue, False)
             End If
-            ConstantValue.Text = String.Empty
+            If lstColombo.Count > 0 Then lstColombo.First.ConstantValue.Text = String.Empty Else ConstantValue.Text = String.Empty
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("BuildFilterConditionDialog", "OnSelectionChanged", ex.Message)
         End Try
@@ -720,7 +722,11 @@ Public Class BuildFilterConditionDialog
 
             End If
             rowinf.Clear()
+            Dim oldControls As Control() = Me.ControlPanel.Controls.Cast(Of Control)().ToArray()
             Me.ControlPanel.Controls.Clear()
+            For Each oldControl As Control In oldControls
+                oldControl.Dispose()
+            Next
             EachRowCount = 0
             AddRow()
         Catch ex As Exception
@@ -1557,7 +1563,7 @@ Public Class BuildFilterConditionDialog
     End Sub
 
     Private Sub OnFieldTypeChanged(ByVal sender As Object, ByVal e As EventArgs)
-        If Not String.IsNullOrEmpty(PropertyValue.Text) Then
+        If Object.Equals(sender, FieldType) AndAlso Not String.IsNullOrEmpty(PropertyValue.Text) Then
             Dim lstFieldInfo = From comoboItem In onlyFil
                                Where comoboItem.FieldName.Equals(PropertyValue.Text, StringComparison.InvariantCultureIgnoreCase)
                                Select comoboItem
@@ -1589,8 +1595,9 @@ Public Class BuildFilterConditionDialog
             End If
             LoadOperators(PropertyValue, False)
         Else
-            ' When the editing row's property combo is empty, the sender is looked up among the
-            ' committed rows, and that row's controls are updated.
+            ' When the sender is a committed row's field type combo, or the editing row's property
+            ' combo is empty, the sender is looked up among the committed rows, and that row's
+            ' controls are updated.
             Dim lstColombo = From row In rowinf
                              Where Object.Equals(sender, row.FieldType)
                              Select row
@@ -1612,7 +1619,7 @@ Public Class BuildFilterConditionDialog
                     objRuleInformation.ModifiedDateValue.Visible = True
                     objRuleInformation.BooleanValue.Visible = False
                 Else
-                    If objRuleInformation.PropertyValue.Text.Equals("Modified") OrElse objRuleInformation.PropertyValue.Text.Equals("Created") OrElse objRuleInformation.PropertyValue.Text.Equals("DateTime") Then
+                    If objRuleInformation.PropertyValue.Text.Equals("Modified") OrElse objRuleInformation.PropertyValue.Text.Equals("Created") OrElse objRuleInformation.FieldType.Text.Equals("DateTime") Then
                         objRuleInformation.ConstantValue.Visible = False
                         objRuleInformation.DatePicker.Visible = True
                         objRuleInformation.ModifiedDateValue.Visible = False
@@ -1639,8 +1646,8 @@ Public Class BuildFilterConditionDialog
                     objRuleInformation.OperatorValue.Items.Remove("Changed")
                 End If
                 If objRuleInformation.FieldType.Text.Equals("Number") OrElse _
-                PropertyValue.Text.Equals("Content Type Name") OrElse _
-                PropertyValue.Text.Equals("Approval Status") OrElse _
+                objRuleInformation.PropertyValue.Text.Equals("Content Type Name") OrElse _
+                objRuleInformation.PropertyValue.Text.Equals("Approval Status") OrElse _
                 objRuleInformation.FieldType.Text.Equals("DateTime") OrElse _
                 objRuleInformation.FieldType.Text.Equals("Currency") Then
                     objRuleInformation.OperatorValue.Items.Remove("Starts With")
