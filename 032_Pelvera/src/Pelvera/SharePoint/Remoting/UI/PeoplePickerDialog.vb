@@ -56,6 +56,22 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
 #Region " Local Methods and Functions "
 
+        Private Sub UpdateRowCountLabel()
+            If Me.InvokeRequired Then
+                Me.Invoke(New MethodInvoker(AddressOf UpdateRowCountLabel))
+                Return
+            End If
+            If _AllowMultiSelect Then
+                Me.RowCountLabel1.Text = Me.PeopleListView.Items.Count & " objects found"
+            Else
+                Me.RowCountLabel2.Text = Me.PeopleListView.Items.Count & " objects found"
+            End If
+        End Sub
+
+        Private Sub ClearPeopleListViewSorter()
+            Me.PeopleListView.ListViewItemSorter = Nothing
+        End Sub
+
         Private Sub PreparePickedPeopleList()
             ' The list is built on the first read of People and then kept. Later changes to the
             ' picker list are not reflected. If building fails part way, the partial list is the
@@ -112,11 +128,11 @@ Namespace Pelvera.SharePoint.Remoting.UI
             Try
                 _processStatusUpdater.MarqueeStyle = False
                 totalCount = Me.PeopleListView.SelectedItems.Count
-                Me.PickerListView.BeginUpdate()
+                Me.PickerListView.Invoke(New MethodInvoker(AddressOf Me.PickerListView.BeginUpdate))
 
                 ' In single-select mode the picker holds at most one entry, so the previous pick
                 ' is dropped first.
-                If Not _AllowMultiSelect Then Me.PickerListView.Items.Clear()
+                If Not _AllowMultiSelect Then Me.PickerListView.Invoke(New MethodInvoker(AddressOf Me.PickerListView.Items.Clear))
 
                 For Each item As ListViewItem In Me.PeopleListView.SelectedItems
                     ' The picker item key is the account name, so the same account is never added
@@ -142,7 +158,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
             Catch exp As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("PeoplePickerDialog", "AddItems", exp.Message)
             Finally
-                Me.PickerListView.EndUpdate()
+                Me.PickerListView.Invoke(New MethodInvoker(AddressOf Me.PickerListView.EndUpdate))
             End Try
         End Sub
 
@@ -160,7 +176,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
                 ' With no sorter set, results stay in arrival order and each Add avoids a re-sort.
                 ' The user reapplies a sort by clicking a column header.
-                Me.PeopleListView.ListViewItemSorter = Nothing
+                Me.PeopleListView.Invoke(New MethodInvoker(AddressOf ClearPeopleListViewSorter))
 
                 request = _spWeb.RequestManager
                 ' A new handler is made for each search, so its result counter starts at zero
@@ -186,7 +202,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                 _processStatusUpdater.MarqueeStyle = False
 
                 totalCount = Me.PickerListView.SelectedItems.Count
-                Me.PickerListView.BeginUpdate()
+                Me.PickerListView.Invoke(New MethodInvoker(AddressOf Me.PickerListView.BeginUpdate))
 
                 For Each item As ListViewItem In Me.PickerListView.SelectedItems
                     Me.PickerListView.Invoke(New RemovePickerItem(AddressOf Me.PickerListView.Items.Remove), item)
@@ -198,7 +214,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
             Catch exp As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("PeoplePickerDialog", "RemoveItems", exp.Message)
             Finally
-                Me.PickerListView.EndUpdate()
+                Me.PickerListView.Invoke(New MethodInvoker(AddressOf Me.PickerListView.EndUpdate))
             End Try
         End Sub
 
@@ -512,6 +528,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                             ' = 24.5, which CInt rounds to 24.
                             _MainDialog._processStatusUpdater.OnProcessStatusUpdate("Loading objects...", CInt(_ItemsSearched / totalItems * 100))
                             _picklist.Invoke(New AddListViewItem(AddressOf _picklist.Items.Add), pickItem)
+                            _MainDialog.UpdateRowCountLabel()
 
                         End If
                     Catch exp As Exception
