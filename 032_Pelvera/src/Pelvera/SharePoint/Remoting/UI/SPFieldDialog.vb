@@ -53,7 +53,7 @@ Public Class SPFieldDialog
     End Sub
 
     Private Sub ContentView_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ContentView.CellValueChanged
-        If CollectingProcess = True And e.ColumnIndex = 2 Then
+        If CollectingProcess = True And e.ColumnIndex = 2 AndAlso e.RowIndex < FieldPositions.Count Then
             Dim rawPosition As Integer = e.RowIndex
             Dim _position As Integer = Me.ContentView.Rows(e.RowIndex).Cells(2).Value
             RearrangePosition(rawPosition, _position)
@@ -89,7 +89,7 @@ Public Class SPFieldDialog
             For Each Item As DataGridViewRow In ContentView.Rows
                 ' Keys are unique because positions are a permutation. The result is an empty
                 ' string when nothing is ticked.
-                If Item.Cells("IncludeFieldColumn").Value = True Then
+                If Item.Tag IsNot Nothing AndAlso Item.Cells("IncludeFieldColumn").Value = True Then
                     ' The "ows_" prefix is stripped from the internal name kept in Tag.
                     _fields.Add(Item.Cells("FieldPositionColumn").Value, "<FieldRef Name=" + Global.Pelvera.Windows.Application.Text.StringFormat.Quotes(Item.Tag.Replace("ows_", "")) + "/>")
                 End If
