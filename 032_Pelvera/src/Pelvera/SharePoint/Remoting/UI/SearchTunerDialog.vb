@@ -63,8 +63,8 @@ Public Class SearchTunerDialog
 
     Private Sub LoadSettings(ByVal settings As SearchRules)
         If Not settings Is Nothing Then
-            Dim isCurrentSiteAndSubSite As Boolean = IIf(settings.Scope, ScopeLevel.AllContentInIndex, ScopeLevel.CurrentSiteAndSubSite)
-            Dim EnableAllResults As Boolean = IIf(settings.SearchEnumeration, SearchEnumerationLevel.All, SearchEnumerationLevel.ItemsOnly)
+            Dim isCurrentSiteAndSubSite As Boolean = (settings.searchScopeLevel <> ScopeLevel.AllContentInIndex)
+            Dim EnableAllResults As Boolean = (settings.SearchEnumeration = SearchEnumerationLevel.All)
             SearchCurrentSiteAndItsSubsiteOption.Checked = isCurrentSiteAndSubSite
             AllContentIndexOption.Checked = Not isCurrentSiteAndSubSite
             AllResultsRadioButton.Checked = EnableAllResults
