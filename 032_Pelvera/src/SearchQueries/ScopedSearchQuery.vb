@@ -113,7 +113,7 @@ Namespace SearchQueries
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ExcelDocuments
                     resultTypeQueryString = ResourceStrings.ScopedExcelDocumentsType()
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.FormLibrary
-                    resultTypeQueryString = ResourceStrings.ScopedDocumentLibraryType()
+                    resultTypeQueryString = ResourceStrings.ScopedFormLibraryType()
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Issues
                     resultTypeQueryString = ResourceStrings.ScopedIssuesType()
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.KPIList
