@@ -45,7 +45,7 @@ Namespace SearchQueries
                 _queryBuilder.Append(ResourceStrings.QueryStart())
                 _queryBuilder.Append(ResourceStrings.QueryTextStart())
                 ' With + on strings, VB treats a Nothing search text as an empty string.
-                _queryBuilder.Append(_searchText + ResourceStrings.QueryTextEnd())
+                _queryBuilder.Append(System.Security.SecurityElement.Escape(_searchText) + ResourceStrings.QueryTextEnd())
                 _queryBuilder.Append(ResourceStrings.QueryContextEnd())
                 _queryBuilder.Append(ResourceStrings.StartRowStart() + CStr(_startRow) + ResourceStrings.StartRowEnd())
                 _queryBuilder.Append(ResourceStrings.RowLimitStart() + CStr(_rowLimit) + ResourceStrings.RowLimitEnd())
