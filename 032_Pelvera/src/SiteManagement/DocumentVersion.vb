@@ -87,7 +87,7 @@ Namespace SiteManagement
 				' property table again on every call. CInt throws if the stored value cannot be
 				' converted.
 				If (_size = 0) Then
-                    If (Me._properties.ContainsKey(ResourceStrings.eec())) Then
+                    If (Not Me._properties Is Nothing AndAlso Me._properties.ContainsKey(ResourceStrings.eec())) Then
                         _size = CInt(Me._properties(ResourceStrings.eec()))
 					End If
 				End If
@@ -356,6 +356,7 @@ Namespace SiteManagement
             _creatorId = CStr(CType(SPfile.CreatedBy, Microsoft.SharePoint.Client.Principal).Id)
             _author = CType(SPfile.CreatedBy, Microsoft.SharePoint.Client.Principal).LoginName
             _downloadUrl = Context.SiteInfo.RootWeb.SiteUrl & ResourceStrings.Ψ() & SPfile.Url
+            _fileUrl = _downloadUrl
         End Sub
 
 		Private Sub LoadProperties(ByVal pSettings As Hashtable)
