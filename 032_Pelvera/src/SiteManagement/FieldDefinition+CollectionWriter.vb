@@ -54,7 +54,7 @@ Namespace SiteManagement
 
             Private Sub Initialize()
                 _context = _owner.OwnerList
-                _requestManager = _context.oaEI1
+                _requestManager = If(_context Is Nothing, Nothing, _context.oaEI1)
                 _pageNumber = 1
                 _itemsInPage = 1
                 ' Without a context, or when jkm is below 2, no output folder is set and no files
@@ -478,6 +478,7 @@ Namespace SiteManagement
                     If (Directory.Exists(_outputFolder)) Then
                         ' The delete is recursive and removes the list, index and page files
                         ' together.
+                        ClosePageWriters()
                         Directory.Delete(_outputFolder, True)
                     End If
 
@@ -486,6 +487,11 @@ Namespace SiteManagement
                         Directory.CreateDirectory(_outputFolder)
 
                     End If
+
+                    CreatePaths()
+                    OpenPageWriter()
+                    WriteIndexFile()
+                    WriteListHeader()
 
                     ' Request the folder content collection.
                     StartCollection()
@@ -546,6 +552,7 @@ Namespace SiteManagement
                 Public Sub OnCollect(ByVal result As CollectResult2) Implements ICollectListener.OnCollect
                     Dim resultData As CollectResultData = result
                     Dim fieldValue As String = String.Empty
+                    Dim itemStarted As Boolean = False
 
                     Try
                         ' When jkm is above 1, the text value comes from FieldValuesAsText. If
@@ -583,6 +590,7 @@ Namespace SiteManagement
                         ' This item element is closed in the Finally block, not after the field
                         ' value.
                         _ownerScope._pageXmlWriter.WriteStartElement(ResourceStrings.edr())
+                        itemStarted = True
                         ' write the id
                         _ownerScope._pageXmlWriter.WriteStartElement(ResourceStrings.eof())
                         _ownerScope._pageXmlWriter.WriteValue(resultData.ovUPTZ)
@@ -607,8 +615,10 @@ Namespace SiteManagement
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.fjn(), ResourceStrings.fee(), ex9.Message)
                     Finally
                         ' The count advances even when writing the item failed.
-                        _ownerScope._pageXmlWriter.WriteEndElement()
-                        _ownerScope._pageXmlWriter.Flush()
+                        If (itemStarted) Then
+                            _ownerScope._pageXmlWriter.WriteEndElement()
+                            _ownerScope._pageXmlWriter.Flush()
+                        End If
                         _ownerScope._itemsInPage += 1
                     End Try
 
