@@ -314,7 +314,7 @@ Namespace SiteManagement
                     End If
                 Catch ex As SoapException
                     ' The SOAP fault's detail carries the server's own message.
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource, ResourceStrings.PushSoapError, ex.Detail.InnerText)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource, ResourceStrings.PushSoapError, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message))
                     pushed = False
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogSource, ResourceStrings.PushError, ex.Message)
@@ -339,7 +339,8 @@ Namespace SiteManagement
                 SchemaElement.Attributes(ResourceStrings.StateAttribute).Value = False
                 ' The original type and state are restored only when the push fails. After a
                 ' success the text settings stay in the schema element.
-                If Not Me.PushToServer() Then
+                result = Me.PushToServer()
+                If Not result Then
                     SchemaElement.Attributes(ResourceStrings.TypeAttribute).Value = originalType
                     SchemaElement.Attributes(ResourceStrings.StateAttribute).Value = originalState
                 End If
@@ -462,7 +463,7 @@ Namespace SiteManagement
                             ' Each entry takes width characters, and the last of them is dropped
                             ' as a delimiter. With widths "3 4", textStart is 4, the text has 7
                             ' characters, and the entries are characters 0 to 1 and 3 to 5.
-                            parts.Insert(index, text.Substring(offset, width - 1).Trim)
+                            parts.Add(text.Substring(offset, width - 1).Trim)
                         End If
                         ' The offset advances even when a width below 1 adds no entry.
                         offset = offset + width
