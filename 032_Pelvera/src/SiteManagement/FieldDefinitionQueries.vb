@@ -61,12 +61,12 @@ Namespace SiteManagement
                             ' If parsing fails, TryParse sets dateValue to DateTime.MinValue, and
                             ' the query is still built from that date. Parsing uses the owning
                             ' list's locale, not the machine's.
-                            DateTime.TryParse(encodedValue, culture, DateTimeStyles.None, dateValue)
+                            DateTime.TryParse(fieldValue, culture, DateTimeStyles.None, dateValue)
                             queryNode.InnerXml = String.Concat(MessageStrings.hqk(), InternalFieldName, MessageStrings.hrn(), dateValue.ToString(MessageStrings.eib()), MessageStrings.ggn())
                         Catch ex As Exception
-                            ' A failure here is only logged. queryNode keeps no query text and the
-                            ' request is still sent.
+                            ' A failure here is logged and rethrown, so no request is sent.
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.hqn(), MessageStrings.hpl(), New Object() {MessageStrings.hro(), encodedValue, ex.Message})
+                            Throw
                         End Try
                     Else
                         queryNode.InnerXml = String.Concat(MessageStrings.hqk(), InternalFieldName, MessageStrings.hgl(), encodedValue, MessageStrings.ggn())
@@ -100,10 +100,11 @@ Namespace SiteManagement
                         Try
                             Dim dateValue As DateTime = DateTime.Now
                             Dim culture As New CultureInfo(_ownerList.LocaleId)
-                            DateTime.TryParse(encodedValue, culture, DateTimeStyles.None, dateValue)
+                            DateTime.TryParse(fieldValue, culture, DateTimeStyles.None, dateValue)
                             queryText = String.Concat(MessageStrings.hqk(), InternalFieldName, MessageStrings.hrn(), dateValue.ToString(MessageStrings.eib()), MessageStrings.ggn())
                         Catch ex As Exception
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.hqn(), MessageStrings.hpl(), New Object() {MessageStrings.hro(), encodedValue, ex.Message})
+                            Throw
                         End Try
                     Else
                         queryText = String.Concat(MessageStrings.hqk(), InternalFieldName, MessageStrings.hgl(), encodedValue, MessageStrings.ggn())
@@ -340,11 +341,11 @@ Namespace SiteManagement
                         viewFieldsNode.InnerXml = MessageStrings.hga()
                         queryOptionsNode = requestDoc.CreateElement(MessageStrings.gkx())
                         ' A blank folderUrl searches the list root. Otherwise folderUrl is
-                        ' inserted into the options as given, without encoding.
+                        ' HTML-encoded and inserted into the options.
                         If String.IsNullOrEmpty(folderUrl) Then
                             queryOptionsNode.InnerXml = MessageStrings.hql()
                         Else
-                            queryOptionsNode.InnerXml = String.Concat(MessageStrings.hrm(), folderUrl, MessageStrings.hfu())
+                            queryOptionsNode.InnerXml = String.Concat(MessageStrings.hrm(), HttpUtility.HtmlEncode(folderUrl), MessageStrings.hfu())
                         End If
 
                         listService = New Lists()
@@ -478,7 +479,7 @@ Namespace SiteManagement
                     If String.IsNullOrEmpty(folderUrl) Then
                         queryOptions.Append(MessageStrings.hgb())
                     Else
-                        queryOptions.Append(String.Concat(MessageStrings.hgc(), folderUrl, MessageStrings.hfu()))
+                        queryOptions.Append(String.Concat(MessageStrings.hgc(), HttpUtility.HtmlEncode(folderUrl), MessageStrings.hfu()))
                     End If
                     ' Only these three scopes add an option. Any other scope leaves just the
                     ' folder option built above.
