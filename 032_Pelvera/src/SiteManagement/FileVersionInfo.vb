@@ -126,7 +126,7 @@ Public Class FileVersionInfo
                         sb.Append(valueString)
                     Next
 
-                    Me.m_propertyDigest = System.Text.Encoding.ASCII.GetBytes(sb.ToString).ToString
+                    Me.m_propertyDigest = System.Text.Encoding.ASCII.GetBytes(sb.ToString).Length.ToString
                 End If
 
             Catch ex As Exception
