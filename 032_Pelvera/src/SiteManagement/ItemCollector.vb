@@ -339,7 +339,7 @@ Partial Public Class SharePointWeb
                                 Dim groupName As String = -1
                                 Try
                                     _relativeUrl = _container.ParentFolder
-                                    _relativeUrl = _relativeUrl.Substring(_container.ParentFolder.Length + 1)
+                                    _relativeUrl = searchScopeUrl.Substring(_webSite.SiteUrl.Length + 1)
                                 Catch ex As Exception
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.CollectorLogSource, Resources2.MessageStrings.CollectorLogFormat, Resources2.MessageStrings.RootFolderError, ex.Message)
                                 End Try
