@@ -606,7 +606,7 @@ Namespace SiteManagement
                             Case Resources2.MessageStrings.fiv(), Resources2.MessageStrings.fgh()
                                 isTarget = True
                             Case Resources2.MessageStrings.eha(), Resources2.MessageStrings.egz()
-                                isSecondary = False
+                                isSecondary = True
                         End Select
 
                         internalName = _Text.RpcText.GetRpcInternalName(fld.Name)
@@ -903,6 +903,7 @@ Namespace SiteManagement
                         Case Resources2.MessageStrings.fiv(), Resources2.MessageStrings.fgh()
                             itemValue = fieldValue.Replace(Resources2.MessageStrings.fja(), Resources2.MessageStrings.fir())
                             itemValue = itemValue.Replace(Resources2.MessageStrings.fiz(), Resources2.MessageStrings.fir())
+                            values.Item(internalName) = itemValue
                         Case Resources2.MessageStrings.gve()
                             Select Case fld.LookupList
                                 Case Resources2.MessageStrings.eta()
@@ -1009,7 +1010,7 @@ Namespace SiteManagement
                     accountName = mParentItem.ParentList.Context.LookupAccountName(CStr(number))
                     If accountName IsNot Nothing AndAlso accountName <> String.Empty Then
                         result = result + accountName + Resources2.MessageStrings.env()
-                    Else
+                    ElseIf index + 1 < tokens.Length Then
                         accountName = tokens(index + 1)
                         result = result + accountName + Resources2.MessageStrings.env()
                     End If
