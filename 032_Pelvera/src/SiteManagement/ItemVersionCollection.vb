@@ -273,9 +273,9 @@ Namespace SiteManagement
                                 versionTable = New ItemHistory.FieldVersionDataTable()
                                 ReadFieldVersions(field.Name, versionsElement, versionTable)
                                 properties = _item.Properties
-                                ' The stored Modified text is read as UTC when it has no zone, and
-                                ' the result is kept in UTC.
-                                If properties IsNot Nothing AndAlso properties.ContainsKey(ResourceStrings.ModifiedKey()) AndAlso Date.TryParse(CStr(properties(ResourceStrings.ModifiedKey())), culture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, versionDate) Then
+                                ' The stored Modified text is read back in the thread culture it
+                                ' was written in, without any shift.
+                                If properties IsNot Nothing AndAlso properties.ContainsKey(ResourceStrings.ModifiedKey()) AndAlso Date.TryParse(CStr(properties(ResourceStrings.ModifiedKey())), CultureInfo.CurrentCulture, DateTimeStyles.None, versionDate) Then
                                     ' This picks the latest value recorded at or before that time.
                                     ' An empty result leaves the column untouched.
                                     label = GetVersionValue(versionDate, versionTable, True)
@@ -298,7 +298,7 @@ Namespace SiteManagement
                                 For Each version In InnerList
                                     Try
                                         properties = version.Properties
-                                        If properties IsNot Nothing AndAlso properties.ContainsKey(ResourceStrings.ModifiedKey()) AndAlso Date.TryParse(CStr(properties(ResourceStrings.ModifiedKey())), culture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, versionDate) Then
+                                        If properties IsNot Nothing AndAlso properties.ContainsKey(ResourceStrings.ModifiedKey()) AndAlso Date.TryParse(CStr(properties(ResourceStrings.ModifiedKey())), CultureInfo.CurrentCulture, DateTimeStyles.None, versionDate) Then
                                             versionLabel = GetVersionValue(versionDate, versionTable, True)
                                             If versionLabel <> String.Empty Then
                                                 versionValue = ItemNode.CleanRpcValue(versionLabel)
@@ -521,7 +521,7 @@ Namespace SiteManagement
                     Dim columnName As String
                     Try
                         modified = DateParser.ParseDate(node.Attributes(ResourceStrings.ModifiedField()).Value, New CultureInfo(_item.OwnerList.LocaleId))
-                        rawValue = CStr(IIf(Not (node.Attributes(fieldName).Value Is DBNull.Value), node.Attributes(fieldName).Value, ""))
+                        rawValue = node.GetAttribute(fieldName)
                         value = rawValue
                         Select Case field.TypeName
                             Case ResourceStrings.SkippedFieldType()
@@ -705,7 +705,7 @@ Namespace SiteManagement
                     account = _item.OwnerList.Context.LookupAccountName(CStr(id))
                     If account IsNot Nothing AndAlso account <> String.Empty Then
                         result = result & account & ResourceStrings.ListSeparator()
-                    Else
+                    ElseIf index + 1 < parts.Length Then
                         account = parts(index + 1)
                         result = result & account & ResourceStrings.ListSeparator()
                     End If
@@ -919,7 +919,7 @@ Namespace SiteManagement
                 For Each node In versionsElement.ChildNodes
                     Try
                         modified = DateParser.ParseDate(node.Attributes(ResourceStrings.ModifiedField()).Value, New CultureInfo(_item.OwnerList.LocaleId))
-                        value = CStr(IIf(Not (node.Attributes(fieldName).Value Is DBNull.Value), node.Attributes(fieldName).Value, ""))
+                        value = node.GetAttribute(fieldName)
                     Catch ex As Exception
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.VersionLogSource(), ResourceStrings.FillTableError(), ex.Message)
                         modified = Date.UtcNow
@@ -1005,7 +1005,7 @@ Namespace SiteManagement
                 labelRecords = From versiondata In _changes
                                Where String.Equals(versiondata.Key, ResourceStrings.VersionLabelField(), StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(versiondata.Label, versionId, StringComparison.CurrentCultureIgnoreCase)
                                Select versiondata
-                If labelRecords IsNot Nothing Then
+                If labelRecords.Any() Then
                     ' The time of the record whose version label equals versionId replaces the
                     ' passed date. The match below then uses the server's modified time for that
                     ' version.
