@@ -327,12 +327,13 @@ Partial Public Class ListDefinition
 
         ' Any failure, including a locked or unwritable cache file, is logged here and not
         ' rethrown. Callers never see an exception and cannot tell whether the entry was written.
+        Dim objXmlTextWriter As XmlTextWriter = Nothing
+        Dim strWrite As FileStream = Nothing
         Try
-            Dim objXmlTextWriter As XmlTextWriter
             Dim byteText() As Byte = Encoding.UTF8.GetBytes(ResourceStrings.hfm())
             If System.IO.File.Exists(sLocalFileLocation) Then
                 bFileExists = True
-                Dim strWrite As FileStream = System.IO.File.OpenWrite(sLocalFileLocation)
+                strWrite = System.IO.File.OpenWrite(sLocalFileLocation)
                 ' Steps back over the last byteText.Length bytes, so the new element overwrites
                 ' the file's closing text and that text is written again after it. The file must
                 ' end with exactly the bytes of hfm() in UTF-8, or the result is no longer
@@ -375,6 +376,13 @@ Partial Public Class ListDefinition
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.glm(), ResourceStrings.gln(), ex.Message)
+        Finally
+            If objXmlTextWriter IsNot Nothing AndAlso objXmlTextWriter.WriteState <> WriteState.Closed Then
+                objXmlTextWriter.Close()
+            End If
+            If strWrite IsNot Nothing Then
+                strWrite.Close()
+            End If
         End Try
     End Sub
 
@@ -2167,6 +2175,8 @@ Partial Public Class ListDefinition
                             ' added or reported. This check runs only for sources of 2010 or
                             ' later.
                             If Object.Equals(targetList.ListId, ListId) Then
+                                sourceList = Nothing
+                                targetList = Nothing
                                 Continue For
                             End If
                         End If
@@ -2265,6 +2275,7 @@ Partial Public Class ListDefinition
                             bCanAdd = True
                         End If
                     Catch ex As SoapException
+                        bAdded = False
                         If String.IsNullOrEmpty(webPartTitle) Then
                             errors.Add(ResourceStrings.efi() & webPartId & ResourceStrings.egb() & ex.Detail.InnerText)
                         Else
@@ -2285,6 +2296,7 @@ Partial Public Class ListDefinition
                         failedDescriptor.ConnectionId = webPartDoc.OuterXml
                         failedWebParts.Add(failedDescriptor)
                     Catch ex As Exception
+                        bAdded = False
                         errors.Add(ResourceStrings.efi() & webPartTitle & ResourceStrings.egb() & ex.Message)
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.hby(), ResourceStrings.hci(), ex.Message & webPartTitle & webPartDoc.OuterXml)
                     Finally
@@ -2309,8 +2321,12 @@ Partial Public Class ListDefinition
                 errors.Add(ResourceStrings.efi() & webPartTitle & ResourceStrings.egb() & ex.Message)
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.een(), ResourceStrings.hck(), ex.Message & targetPageUrl)
             Finally
-                sourceService.Dispose()
-                targetService.Dispose()
+                If sourceService IsNot Nothing Then
+                    sourceService.Dispose()
+                End If
+                If targetService IsNot Nothing Then
+                    targetService.Dispose()
+                End If
                 pageWebParts = Nothing
             End Try
 
@@ -2445,7 +2461,10 @@ Partial Public Class ListDefinition
         _enableModeration = PermissionConverter.ParseBool(oProperties.EnableModeration, _enableModeration)
         _allowMultiResponses = PermissionConverter.ParseBool(oProperties.AllowMultiResponses, _allowMultiResponses)
         _forceCheckout = PermissionConverter.ParseBool(oProperties.RequireCheckout, _forceCheckout)
-        _schemaVersion = CInt(PermissionConverter.ParseBool(oProperties.Version, CBool(_schemaVersion)))
+        Dim iVersion As Integer
+        If Integer.TryParse(Convert.ToString(oProperties.Version), NumberStyles.Integer, CultureInfo.InvariantCulture, iVersion) Then
+            _schemaVersion = iVersion
+        End If
     End Sub
 
     ''' <summary>
@@ -2467,7 +2486,8 @@ Partial Public Class ListDefinition
         Dim bResult As Boolean
         sTargetUrl = targetList.Context.SiteUrl.Trim().TrimEnd("/"c) & ResourceStrings.Ψ() & sFileName
         sSourceUrl = Context.SiteUrl.Trim().TrimEnd("/"c) & ResourceStrings.Ψ() & sFileName
-        RequestManager.ModernCollector.UploadFile(Me, sFileName, oContent)
+        targetList.RequestManager.ModernCollector.UploadFile(targetList, sFileName, oContent)
+        bResult = True
         Return bResult
     End Function
 
