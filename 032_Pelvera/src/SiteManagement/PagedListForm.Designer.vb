@@ -109,7 +109,7 @@ Partial Class PagedListForm
         Me.NextToolStripButton.Name = "btnNext"
         Me.NextToolStripButton.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.NextToolStripButton.Size = New System.Drawing.Size(23, 22)
-        Me.NextToolStripButton.Text = "Previous"
+        Me.NextToolStripButton.Text = "Next"
         '
         'ListView
         '
