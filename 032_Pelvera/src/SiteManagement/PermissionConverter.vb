@@ -703,10 +703,6 @@ Namespace SiteManagement
 				result = result + PortalUtilities.GetPortalRightString(PortalRight.CreatePersonalSite)
 			End If
 
-			If (objPortalRight And PortalRight.CreateSSCSite) = PortalRight.CreateSSCSite Then
-				result = result + PortalUtilities.GetPortalRightString(PortalRight.CreateSSCSite)
-			End If
-
 			If (objPortalRight And PortalRight.ManageAudiences) = PortalRight.ManageAudiences Then
 				result = result + PortalUtilities.GetPortalRightString(PortalRight.ManageAudiences)
 			End If
