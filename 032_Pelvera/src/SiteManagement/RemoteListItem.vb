@@ -742,7 +742,7 @@ Namespace SiteManagement
                             If String.Equals(field.Name, ResourceStrings.eqq(), StringComparison.InvariantCultureIgnoreCase) Then
                                 Dim contentType As ContentTypeInfo = Me.ListContext.FindContentTypeByName(pair.Value)
                                 If contentType IsNot Nothing Then
-                                    Me._fieldValues.Add(ResourceStrings.enr(), contentType.axx)
+                                    Me._fieldValues(ResourceStrings.enr()) = contentType.axx
                                     Me._fieldValues.Add(pair.Key, value)
                                 End If
                             Else
@@ -1536,6 +1536,7 @@ Namespace SiteManagement
                             Return Me.ListContext.MakeItemReference(leaf, info.ObjectName, info.Id)
                         Catch ex As Exception
                             message = ex.Message
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.hfq(), ResourceStrings.eim(), message & ResourceStrings.fyw() & query & ResourceStrings.efj())
                             Exit For
                         End Try
                     Next
