@@ -273,7 +273,9 @@ Namespace SiteManagement
                                 ' The primary and secondary fields resolve by LookupId and keep
                                 ' the raw SPO string. Other user fields resolve by LookupValue and
                                 ' stay empty when unset.
-                                If String.Equals(scoWithOutValue.Name, MessageStrings.PrimaryLookupField(), StringComparison.InvariantCultureIgnoreCase) Then
+                                If fieldUV Is Nothing Then
+                                    sValue = String.Empty
+                                ElseIf String.Equals(scoWithOutValue.Name, MessageStrings.PrimaryLookupField(), StringComparison.InvariantCultureIgnoreCase) Then
                                     _contentLink = CStr(fieldUV.LookupId)
                                     _primaryRawValue = d.Value
                                     _primaryLookupValue = Site.ResolveLookupValue(CStr(fieldUV.LookupId))
@@ -387,7 +389,10 @@ Namespace SiteManagement
 
                             ElseIf sPropertyType = MessageStrings.UrlFieldType() Then
 
-                                propertiesCSO.TryGetValue(scoWithOutValue.Name, sValue)
+                                Dim urlObj As Object = Nothing
+                                propertiesCSO.TryGetValue(scoWithOutValue.Name, urlObj)
+                                Dim urlValue As FieldUrlValue = TryCast(urlObj, FieldUrlValue)
+                                sValue = If(urlValue IsNot Nothing, urlValue.Url, CStr(urlObj))
 
                             ElseIf sPropertyType = MessageStrings.IntegerFieldType() Then
                                 propertiesCSO.TryGetValue(scoWithOutValue.Name, sValue)
@@ -549,6 +554,7 @@ Namespace SiteManagement
                 _connectionStatus = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectStatus.Verified
             Catch ex As Exception
 
+                _connectionStatus = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectStatus.Error
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.LogSource(), MessageStrings.LoadFieldValuesFailed(), ex.Message)
 
             End Try
