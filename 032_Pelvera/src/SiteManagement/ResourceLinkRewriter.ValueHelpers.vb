@@ -392,7 +392,7 @@ Namespace SiteManagement
                 ' targetList comes from the root element check or from the last list id property,
                 ' whichever resolved last.
                 If Not targetList Is Nothing Then
-                    If Not propertyNodes Is Nothing Then
+                    If Not propertyNodes Is Nothing AndAlso propertyNodes.Count > 0 Then
 
 
                         ' Ids are written in upper case. The same list id goes bare into one
@@ -587,8 +587,10 @@ Namespace SiteManagement
                     Else
                         ' The fallback is the entry right after the number. index counts every
                         ' entry, numeric or not, so it stays aligned with parts.
-                        resolvedName = parts(index + 1)
-                        names += resolvedName & ResourceStrings.env()
+                        If index + 1 < parts.Length Then
+                            resolvedName = parts(index + 1)
+                            names += resolvedName & ResourceStrings.env()
+                        End If
                     End If
 
                 End If
