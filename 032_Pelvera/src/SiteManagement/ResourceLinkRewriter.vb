@@ -118,6 +118,7 @@ Namespace SiteManagement
                     targetCorrespNode = Nothing
                     stringIds = String.Empty
                     usingZone = False
+                    newWebpartId = Guid.Empty
                     webPartFilter.TargetName = mappingOfWebPart.Attributes(ResourceStrings.WebPartIdKey()).Value.Replace(ResourceStrings.ClosingBrace(), ResourceStrings.EmptyText())
 
                     ' Zone matching applies only to parts in the core or parser namespace.
@@ -461,8 +462,10 @@ Namespace SiteManagement
                             If Object.Equals(targetManagedMetadata.ListId, ListId) Then
                                 ' Continue For sits outside the Try below, so this part is neither
                                 ' added nor reported and the Finally below does not run for it.
-                                ' sourceManagedMetadata and targetManagedMetadata keep their
-                                ' values until the next part assigns them.
+                                ' sourceManagedMetadata and targetManagedMetadata are therefore
+                                ' cleared here before the next part.
+                                sourceManagedMetadata = Nothing
+                                targetManagedMetadata = Nothing
                                 Continue For
                             End If
                         End If
@@ -689,12 +692,11 @@ Namespace SiteManagement
                         statusMessages.Add(ResourceStrings.WebPartPrefix() & stringIds & ResourceStrings.CouldNotAddText() & ex.Message)
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogCategory(), ResourceStrings.AddWebPartError(), ex.Message & stringIds & WebpartDocument.OuterXml)
                     Finally
-                        ' usingZone is set before the add call, so a part whose add throws is
-                        ' still recorded here under newWebpartId. That value is then the previous
-                        ' part's id, or Guid.Empty for the first part. Dictionary.Add throws on a
-                        ' key already present, and that exception leaves the loop through the
-                        ' outer handler.
-                        If usingZone = True Then
+                        ' usingZone is set before the add call, but newWebpartId is cleared for
+                        ' each part, so a part whose add throws is not recorded here.
+                        ' Dictionary.Add throws on a key already present, and that exception
+                        ' leaves the loop through the outer handler.
+                        If usingZone = True AndAlso newWebpartId <> Guid.Empty Then
                             Dim webPartTargetObj As New WebPartContext
                             webPartTargetObj.Label = sourcePagesWebPartProp
                             webPartTargetObj.Server = sourceManagedMetadata
@@ -846,10 +848,8 @@ Namespace SiteManagement
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogCategory(), ResourceStrings.ZoneMappingTitle(), ResourceStrings.ListByNameLabel(), ZoneMapMM.ListTitle)
                                         End If
                                     ElseIf (Paramelement1.Attributes(ResourceStrings.NameAttribute()).Value.Equals(ResourceStrings.ZoneIdKey()) Or Paramelement1.Attributes(ResourceStrings.NameAttribute()).Value.Equals(ResourceStrings.ZoneIdAlternateKey())) And Not propertyNode.InnerText Is String.Empty Then
-                                        ' The value comes from the document's ZoneIdKey element,
-                                        ' not from this property node; if that element is missing
-                                        ' this throws and the part is skipped.
-                                        targetSPZoneId = ZoneTargetWebpartDoc.DocumentElement(ResourceStrings.ZoneIdKey()).InnerText
+                                        ' The value comes from this property node.
+                                        targetSPZoneId = propertyNode.InnerText
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.LogCategory(), ResourceStrings.ZoneMappingTitle(), ResourceStrings.ZonePropertyLabel(), targetSPZoneId)
                                     End If
                                 End If
