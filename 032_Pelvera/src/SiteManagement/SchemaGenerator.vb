@@ -361,6 +361,7 @@ Public Class SchemaGenerator
                         ' itself is not changed.
                         TrefName.Add(taxmapField)
                         TrefName.SetAttributeValue(viewUrlAttribute, _targetList.DefaultViewUrl)
+                        TargetListRef.Add(TrefName)
                     End If
                     trCount = trCount + 1
                 Next
@@ -787,7 +788,7 @@ Public Class SchemaGenerator
                         ' earlier call. Its key attribute then selects an external mapping whose
                         ' Tags must contain the suffix.
                         Dim matchingFields = From existingField In FieldCollectionSchema.Elements()
-                                             Where String.Equals(CType(existingField.Element(ResourceStrings.fev()).Attribute(titleAttributeName), String), externalPrefix, StringComparison.InvariantCultureIgnoreCase)
+                                             Where existingField.Element(ResourceStrings.fev()) IsNot Nothing AndAlso String.Equals(CType(existingField.Element(ResourceStrings.fev()).Attribute(titleAttributeName), String), externalPrefix, StringComparison.InvariantCultureIgnoreCase)
                                              Select existingField
                         ' When no earlier field or mapping matches, the field is rejected without
                         ' an errorMessage.
@@ -1212,7 +1213,7 @@ Public Class SchemaGenerator
                         ' call. Its key then has to match a mapping, ignoring case, whose Tags
                         ' include the suffix.
                         Dim matchingFields = From existingField In FieldCollectionSchema.Elements()
-                                             Where String.Equals(CType(existingField.Element(ResourceStrings.fev()).Attribute(titleAttributeName), String), externalPrefix, StringComparison.InvariantCultureIgnoreCase)
+                                             Where existingField.Element(ResourceStrings.fev()) IsNot Nothing AndAlso String.Equals(CType(existingField.Element(ResourceStrings.fev()).Attribute(titleAttributeName), String), externalPrefix, StringComparison.InvariantCultureIgnoreCase)
                                              Select existingField
                         If matchingFields.Count > 0 Then
                             Dim externalTitle As String
@@ -1236,14 +1237,16 @@ Public Class SchemaGenerator
 
         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.hkr(), ResourceStrings.hlh(), sourceField.DisplayName2, isRelationship)
 
-        ' If CreateFieldSchema caught an exception it returned Nothing, which XContainer.Add
-        ' ignores, and isAdd still becomes True.
+        ' If CreateFieldSchema caught an exception it returned Nothing, and the field is neither
+        ' appended nor reported as added.
         If Equals(isRelationship, True) Then
             fieldSchema = CreateFieldSchema(Schema)
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.hkr(), ResourceStrings.hlh(), ResourceStrings.hmi(), fieldSchema)
 
-            _fieldcollectionSchema.Add(fieldSchema)
-            isAdd = True
+            If fieldSchema IsNot Nothing Then
+                _fieldcollectionSchema.Add(fieldSchema)
+                isAdd = True
+            End If
         End If
         Return isAdd
 
