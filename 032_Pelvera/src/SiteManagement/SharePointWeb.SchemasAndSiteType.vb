@@ -120,6 +120,10 @@ Partial Public Class SharePointWeb
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.WebLogSource, Resources2.MessageStrings.ListTemplateServiceError, ex.Message)
+        Finally
+            If webService IsNot Nothing Then
+                webService.Dispose()
+            End If
         End Try
 
 
@@ -259,7 +263,7 @@ Partial Public Class SharePointWeb
             ' only the trailing one.
             If Version.VersionFamily = SPVersionFamily.SharePoint2003 AndAlso userIdentity.EndsWith(Resources2.MessageStrings.PageSuffix, StringComparison.InvariantCultureIgnoreCase) Then
                 ' A missing separator gives -1 + 1 = 0, so the whole identity is kept.
-                Dim command As String = userIdentity.Substring(userIdentity.LastIndexOf(Resources2.MessageStrings.PathSeparators) + 1)
+                Dim command As String = userIdentity.Substring(userIdentity.LastIndexOfAny(Resources2.MessageStrings.PathSeparators) + 1)
                 userDisplayName = command.Replace(Resources2.MessageStrings.PageSuffix, "")
             End If
 
