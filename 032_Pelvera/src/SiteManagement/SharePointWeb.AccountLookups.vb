@@ -170,16 +170,18 @@ Namespace SiteManagement
                             ' is the filter for PrincipalSearcher.
                             domainUser = New UserPrincipal(ctxAD)
                             domainUser.EmailAddress = psEmailId
-                            Dim searcher = New PrincipalSearcher(domainUser)
-                            Dim results = searcher.FindAll()
+                            Using domainUser
+                                Using searcher As New PrincipalSearcher(domainUser), results As PrincipalSearchResult(Of Principal) = searcher.FindAll()
 
-                            ' Only exactly one e-mail match counts as Valid. Zero matches or
-                            ' several matches both give Invalid.
-                            If results.Count() = 1 Then
-                                Return UserStatus.Valid
-                            Else
-                                Return UserStatus.Invalid
-                            End If
+                                    ' Only exactly one e-mail match counts as Valid. Zero matches or
+                                    ' several matches both give Invalid.
+                                    If results.Count() = 1 Then
+                                        Return UserStatus.Valid
+                                    Else
+                                        Return UserStatus.Invalid
+                                    End If
+                                End Using
+                            End Using
                         Else
                             Return UserStatus.Valid
                         End If
@@ -316,7 +318,7 @@ Namespace SiteManagement
 
                 If psUserName IsNot Nothing AndAlso psUserName <> String.Empty Then
 
-                    If _isCancelled = True Then
+                    If _isCancelled = False Then
                         PopulateObject(False)
                     End If
                     Try
