@@ -120,8 +120,8 @@ Partial Public Class SharePointWeb
                 For Each emailTemplateNode As Xml.XmlNode In emailTemplateNodes(0).ChildNodes
                     ' The match is case-sensitive despite Option Compare Text, because
                     ' String.Equals ignores that setting. A child lacking the name attribute
-                    ' throws, which stops the remaining updates.
-                    If (Not (emailTemplateNode.Attributes Is Nothing)) AndAlso ((emailTemplateNode.Attributes(ResourceStrings.NameAttribute()).Value.Equals(nodeName))) Then
+                    ' is skipped.
+                    If (Not (emailTemplateNode.Attributes Is Nothing)) AndAlso (Not (emailTemplateNode.Attributes(ResourceStrings.NameAttribute()) Is Nothing)) AndAlso ((emailTemplateNode.Attributes(ResourceStrings.NameAttribute()).Value.Equals(nodeName))) Then
                         ' Nodes with empty text are left unchanged.
                         If Not emailTemplateNode.InnerText.Equals(String.Empty) Then
                             emailTemplateNode.InnerText = nodeNewValue
