@@ -40,7 +40,7 @@ Namespace SiteManagement
                     ' No separator is inserted, so fileUrl must be relative to the web and carry
                     ' its own leading slash.
                     spFile = context.Web.GetFileByServerRelativeUrl(String.Concat(context.Web.ServerRelativeUrl, fileUrl))
-                    context.Load(spFile, Function(f) f.Name, Function(f) f.ServerRelativeUrl, Function(f) f.ListItemAllFields)
+                    context.Load(spFile, Function(f) f.Name, Function(f) f.ServerRelativeUrl, Function(f) f.ListItemAllFields, Function(f) f.ListItemAllFields.FieldValuesAsText)
                     context.ExecuteQuery()
                     result = listDefinition.MakeFileReference(spFile.Name, spFile.ServerRelativeUrl, spFile.ListItemAllFields.FieldValuesAsText.FieldValues, spFile.ListItemAllFields.FieldValues)
                 End Using
@@ -409,10 +409,10 @@ Namespace SiteManagement
                 Try
                     For Each zone As TimeZoneInfo In TimeZoneInfo.GetSystemTimeZones()
                         ' A system zone matches when its display name equals the stored zone name
-                        ' with GMT replaced by UTC. The stored flag changes only when the matching
+                        ' with GMT replaced by UTC. The stored flag is set to whether the matching
                         ' zone is in daylight saving time on dateValue.
-                        If String.Equals(zone.DisplayName, CStr(_defaultValue.Replace("GMT", "UTC")), StringComparison.InvariantCultureIgnoreCase) AndAlso zone.IsDaylightSavingTime(dateValue) Then
-                            _daylightSupport = zone.SupportsDaylightSavingTime
+                        If String.Equals(zone.DisplayName, CStr(_defaultValue.Replace("GMT", "UTC")), StringComparison.InvariantCultureIgnoreCase) Then
+                            _daylightSupport = zone.IsDaylightSavingTime(dateValue)
                             Exit For
                         End If
                     Next
@@ -434,17 +434,19 @@ Namespace SiteManagement
 
         Public ReadOnly Property SubWebs() As DisplayOptions
             Get
+                Dim collected As DisplayOptions = _displayOptions
                 Try
                     ' Sub-webs are collected once. If collection throws, the object created before
-                    ' the failure stays cached and is returned.
-                    If _displayOptions Is Nothing Then
-                        _displayOptions = New DisplayOptions(Me)
-                        _managementClient.DispatchCollectRequest(RequestManagement.RequestType.CollectSubWeb, _displayOptions, False, "")
+                    ' the failure is returned but not cached, so the next access collects again.
+                    If collected Is Nothing Then
+                        collected = New DisplayOptions(Me)
+                        _managementClient.DispatchCollectRequest(RequestManagement.RequestType.CollectSubWeb, collected, False, "")
+                        _displayOptions = collected
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("Pelvera.SharePoint.Area.Web.SubWebs", "An error occured while trying to retrieve the subwebs.  ", ex.Message)
                 End Try
-                Return _displayOptions
+                Return collected
             End Get
         End Property
 
@@ -547,11 +549,9 @@ Namespace SiteManagement
                                         If scopeId = 1 Then
                                             subString = strTemp.Substring(0, strTemp.LastIndexOf(SPObjectStatic.ForwardSlash, StringComparison.InvariantCultureIgnoreCase)).Trim()
                                         Else
-                                            ' Outside scope 1 the prefix is cut at the last
-                                            ' BackSlash. If that separator is absent, LastIndexOf
-                                            ' gives -1, Substring throws, and the catch below
-                                            ' leaves absoluteURL empty for this element.
-                                            subString = strTemp.Substring(0, strTemp.LastIndexOf(SPObjectStatic.BackSlash, StringComparison.InvariantCultureIgnoreCase)).Trim()
+                                            ' Outside scope 1 the prefix is also cut at the last
+                                            ' ForwardSlash.
+                                            subString = strTemp.Substring(0, strTemp.LastIndexOf(SPObjectStatic.ForwardSlash, StringComparison.InvariantCultureIgnoreCase)).Trim()
                                         End If
                                         ' An empty prefix becomes the ForwardSlash value so that
                                         ' the EndsWith test below still has something to compare.
@@ -586,6 +586,7 @@ Namespace SiteManagement
                                             absoluteURL = SiteUrl & listPath
                                         End If
                                     Catch ex As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("Pelvera.SharePoint.Area.Web.GetList", "An error occured while trying to retrieve the list. ", ex.Message)
                                     End Try
                                 Else
                                     Dim _stsadmList As XmlElement
@@ -611,8 +612,9 @@ Namespace SiteManagement
                             ' A cached element matches when its computed absoluteURL equals
                             ' listUrl ignoring case, or when the trimmed, lowercased listUrl fits
                             ' the pattern formed by absoluteURL plus the Wildcard value under the
-                            ' Like operator, so a URL inside the list can also match.
-                            If String.Equals(absoluteURL, listUrl, StringComparison.InvariantCultureIgnoreCase) OrElse listUrl.Trim().ToLowerInvariant() Like absoluteURL.Trim().ToLowerInvariant() & SPObjectStatic.Wildcard Then
+                            ' Like operator, so a URL inside the list can also match. An element
+                            ' whose absoluteURL is empty never matches.
+                            If Not String.IsNullOrEmpty(absoluteURL) AndAlso (String.Equals(absoluteURL, listUrl, StringComparison.InvariantCultureIgnoreCase) OrElse listUrl.Trim().ToLowerInvariant() Like absoluteURL.Trim().ToLowerInvariant() & SPObjectStatic.Wildcard) Then
                                 Dim xmlDoc As XmlDocument = New XmlDocument()
                                 ' ReadOuterXml moves the reader past this element. That is
                                 ' harmless only because the loop exits right after a match.
