@@ -349,7 +349,7 @@ Namespace SiteManagement
         ''' </summary>
         Public Sub RefreshUniquePermissions()
             ' The value is reread from the server on every call. Nothing is cached for it.
-            Me._allowEdit = SiteHelper.ClientService.HasUniqueRoleAssignments(Me)
+            Me._allowEdit = Not SiteHelper.ClientService.HasUniqueRoleAssignments(Me)
         End Sub
 
         ''' <summary>
