@@ -121,10 +121,11 @@ Namespace SiteManagement
 
             Dim filePath As String = CacheFilePath
             Dim isFileExists As Boolean = False
+            Dim writer As XmlTextWriter = Nothing
+            Dim fs As System.IO.FileStream = Nothing
 
             Try
 
-                Dim writer As XmlTextWriter
                 Dim bytes As Byte() = System.Text.Encoding.UTF8.GetBytes(ResourceStrings.RootEndTag())
 
                 If System.IO.File.Exists(filePath) Then
@@ -132,7 +133,7 @@ Namespace SiteManagement
                     ' OpenWrite does not truncate. That is fine here because the file only grows:
                     ' the record plus the re-added end tag is always longer than the tag it
                     ' overwrites.
-                    Dim fs As System.IO.FileStream = System.IO.File.OpenWrite(filePath)
+                    fs = System.IO.File.OpenWrite(filePath)
                     ' The file must end with exactly the bytes of the root end tag, with nothing
                     ' after it. Seeking back by their length puts the new record where the closing
                     ' tag was. Trailing whitespace or a newline would leave a broken tag in the
@@ -189,6 +190,14 @@ Namespace SiteManagement
                 ' Errors are logged and not rethrown, so a failed append is only visible in the
                 ' log.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.XmlModuleName(), ResourceStrings.AppendXmlRecordFailedMessage(), ex.Message)
+            Finally
+                Try
+                    If writer IsNot Nothing AndAlso writer.WriteState <> WriteState.Closed Then writer.Close()
+                Catch cex As Exception
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.XmlModuleName(), ResourceStrings.AppendXmlRecordFailedMessage(), cex.Message)
+                Finally
+                    If fs IsNot Nothing Then fs.Close()
+                End Try
             End Try
 
         End Sub
