@@ -28,7 +28,7 @@ Namespace SiteManagement
             Dim addWebpartCollection As List(Of WebPartInfo) = Nothing
             Try
                 ' These stay Nothing if service creation fails. The Finally at 510 calls Dispose
-                ' on them unconditionally.
+                ' only on those that were created.
                 Dim sourceWebMgmtSvc As WebPartPagesWebService = Nothing
                 Dim destWebMgmtSvc As WebPartPagesWebService = Nothing
                 Dim strListViewXml As String = String.Empty
@@ -132,6 +132,7 @@ Namespace SiteManagement
                         Dim strWebPartId As String
                         objWebPartInfo = Nothing
                         strWebpartTitle = String.Empty
+                        strListViewXml = String.Empty
                         blnWebpartAdded = False
                         ' The decoration is replaced so the id compares equal to
                         ' WebPartInfo.Id.ToString() and can be parsed by New Guid at 140. The same
@@ -186,9 +187,9 @@ Namespace SiteManagement
                                 oDestList = GetSiteCollectionByName(oSourceList.ListTitle)
                             End If
                         End If
-                        ' strListViewXml is declared outside the loop and is not reset per part.
+                        ' strListViewXml is declared outside the loop and is reset per part.
                         ' If a part has no ViewXml and no ListViewXml property, the value stored
-                        ' for it in the Finally is the one left by an earlier part.
+                        ' for it in the Finally is empty.
                         If oDestPageAspxWPProperties.DocumentElement(ResourceStrings.ViewXmlElement) IsNot Nothing AndAlso oDestPageAspxWPProperties.DocumentElement(ResourceStrings.ViewXmlElement).InnerText IsNot Nothing Then
                             Dim doc As New XmlDocument
                             doc.LoadXml(oDestPageAspxWPProperties.DocumentElement(ResourceStrings.ViewXmlElement).InnerText)
@@ -427,9 +428,11 @@ Namespace SiteManagement
                         ' element take the element-based path at 376.
                         If oDestList IsNot Nothing Then
                             ' On 2010 and later, a part whose mapped list id equals this web's id
-                            ' is skipped outright with no log line. The Finally still runs but
-                            ' records nothing, because blnWebpartAdded is still False.
+                            ' is skipped outright with no log line. The list variables are
+                            ' cleared here and nothing is recorded for the part.
                             If oSourceWeb.Version.Family >= SPVersionFamily.SharePoint2010 AndAlso Object.Equals(oDestList.ListId, WebId) Then
+                                oSourceList = Nothing
+                                oDestList = Nothing
                                 Continue For
                             End If
                             If xmlNodes IsNot Nothing AndAlso xmlNodes.Count > 0 Then
@@ -455,7 +458,9 @@ Namespace SiteManagement
                                 ' Before 2010 the ListName element holds the list id wrapped in
                                 ' GuidPrefix/GuidSuffix. ListGuid, if present, is written without
                                 ' the wrapper.
-                                oDestPageAspxWPProperties.DocumentElement(ResourceStrings.ListNameElement).InnerText = String.Concat(ResourceStrings.GuidPrefix, oDestList.ListId.ToString(), ResourceStrings.GuidSuffix)
+                                If oDestPageAspxWPProperties.DocumentElement(ResourceStrings.ListNameElement) IsNot Nothing Then
+                                    oDestPageAspxWPProperties.DocumentElement(ResourceStrings.ListNameElement).InnerText = String.Concat(ResourceStrings.GuidPrefix, oDestList.ListId.ToString(), ResourceStrings.GuidSuffix)
+                                End If
                                 Try
                                     Dim listGuidNodes As XmlNodeList = oDestPageAspxWPProperties.GetElementsByTagName(ResourceStrings.ListGuidProperty)
                                     If listGuidNodes.Count > 0 Then
@@ -647,8 +652,12 @@ Namespace SiteManagement
                     End Try
                     ' Both services are disposed here, after the home page has been checked in.
                     ' addWebpartCollection is cleared whether or not the loop finished.
-                    sourceWebMgmtSvc.Dispose()
-                    destWebMgmtSvc.Dispose()
+                    If sourceWebMgmtSvc IsNot Nothing Then
+                        sourceWebMgmtSvc.Dispose()
+                    End If
+                    If destWebMgmtSvc IsNot Nothing Then
+                        destWebMgmtSvc.Dispose()
+                    End If
                     addWebpartCollection = Nothing
                 End Try
 
@@ -731,7 +740,7 @@ Namespace SiteManagement
                                                 oViewList = GetSiteCollectionByName(xmlLNode.InnerText)
                                             End If
                                         ElseIf (lNode.Attributes(ResourceStrings.NameAttribute).Value.Equals(ResourceStrings.ViewElement) Or lNode.Attributes(ResourceStrings.NameAttribute).Value.Equals(ResourceStrings.ViewTitleProperty)) And (xmlLNode.InnerText IsNot String.Empty) Then
-                                            strViewName = oDestpageAddedWpProperties.DocumentElement(ResourceStrings.ViewElement).InnerText
+                                            strViewName = xmlLNode.InnerText
                                         End If
                                     End If
                                 Next
