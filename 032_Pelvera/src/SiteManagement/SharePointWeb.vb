@@ -63,6 +63,7 @@ Namespace SiteManagement
                 clientContext.Load(clientContext.Web.SiteGroups)
                 clientContext.ExecuteQuery()
                 For Each _group As RoleAssignment In groupsColl
+                    Dim username As String = String.Empty
                     Try
                         ' Role assignments also cover single users; only non-user principals, such
                         ' as SharePoint and domain groups, are reported as groups.
@@ -73,7 +74,7 @@ Namespace SiteManagement
                             ' only after ExecuteQuery.
                             clientContext.Load(_group.Member)
                             clientContext.ExecuteQuery()
-                            Dim username As String = _group.Member.LoginName
+                            username = _group.Member.LoginName
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.ErrorLogSourceName(), Resources2.MessageStrings.Web017(), Resources2.MessageStrings.Web021())
                             ' The member's login name is the lookup key, and True is passed
                             ' through unchanged.
@@ -81,7 +82,7 @@ Namespace SiteManagement
                             managerCallBack.OnCreateUnavailableGroup(objGroup)
                         End If
                     Catch ex As Exception
-                        ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.ErrorLogSourceName(), Resources2.MessageStrings.Web017(), ex.Message, _group.Member.LoginName)
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.ErrorLogSourceName(), Resources2.MessageStrings.Web017(), ex.Message, username)
                     End Try
                 Next
 
@@ -156,6 +157,7 @@ Namespace SiteManagement
                     ' Roles and members are added in Finally, and only when the group now exists;
                     ' on failure, exceptionMessage already holds the cause. The same proxy is
                     ' handed to both helpers, so it must stay undisposed until after them.
+                    Try
                     If successfulGroupAdded Then
                         If Version.VersionFamily >= 2 Then
                             Dim revisedGroup As SecurityGroup2 = SiteHelper.ModernCollector.GetGroupInfo(Me, group.LoginName)
@@ -177,11 +179,12 @@ Namespace SiteManagement
                         End If
                         AddUsersToGroup(group.Members, userMappings, group.LoginName, MThServer, exceptionMessage)
                     End If
-
+                    Finally
                     If Not MThServer Is Nothing Then
                         MThServer.Dispose()
                         MThServer = Nothing
                     End If
+                    End Try
                 End Try
             Catch exp As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.Web019(), Resources2.MessageStrings.Web008(), exp.Message)
@@ -223,9 +226,11 @@ Namespace SiteManagement
         ''' exceptionMessage keeps only the last failure when several roles fail.
         ''' </summary>
         Public Sub AddGroupToRoles(ByVal roles As RoleDefinitionCollection2, ByVal groupName As String, ByVal Web As Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup, Optional ByRef exceptionMessage As String = "")
+            Dim ownsProxy As Boolean = False
             Try
                 If Web Is Nothing Then
                     Web = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
+                    ownsProxy = True
                     Dim webApplicationUri As String = SiteUrl
                     ' For a site that is not visible and whose root has a parent, the service is
                     ' addressed at the parent web's URL instead of this site's.
@@ -258,6 +263,10 @@ Namespace SiteManagement
             Catch ex As Exception
                 exceptionMessage = String.Concat(Resources2.MessageStrings.AssignmentFailure(), groupName, Resources2.MessageStrings.Web004())
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.UserGroupLogSource(), Resources2.MessageStrings.AddGroupToRoleFailureTitle(), exceptionMessage, ex.Message)
+            Finally
+                If ownsProxy AndAlso Not Web Is Nothing Then
+                    Web.Dispose()
+                End If
             End Try
 
         End Sub
@@ -267,9 +276,11 @@ Namespace SiteManagement
         ''' mapping wins when names repeat, and a user with no mapping keeps its own login name.
         ''' </summary>
         Public Sub AddUsersToGroup(ByVal users As List(Of SiteUser), ByVal userMappings As List(Of NameValuePair), ByVal groupName As String, ByVal Web As Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup, Optional ByRef exceptionMessage As String = "")
+            Dim ownsProxy As Boolean = False
             Try
                 If Web Is Nothing Then
                     Web = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
+                    ownsProxy = True
                     Web.Url = SharePointConnection.BuildServiceUrl(SiteUrl, SharePointConnection.ManagementType.UserGroup)
                     Web.Credentials = SiteHelper.Credentials
                     SiteHelper.ApplySoapAuthentication(Web, SiteUrl)
@@ -288,7 +299,7 @@ Namespace SiteManagement
                         Dim prToBeAdded As SiteUser = FindGroup(userLoginNames)
                         If Not prToBeAdded Is Nothing Then
 
-                            Web.AddUserToGroup(groupName, prToBeAdded.Title, prToBeAdded.LoginName, prToBeAdded.Description, prToBeAdded.Email)
+                            Web.AddUserToGroup(groupName, prToBeAdded.Title, prToBeAdded.LoginName, prToBeAdded.Email, prToBeAdded.Description)
                         Else
                             Dim pr As Pelvera.SharePoint.Remoting.PeopleManagement.PrincipalInfo = FindPrincipal2(userLoginNames)
                             If Not pr Is Nothing Then
@@ -310,6 +321,10 @@ Namespace SiteManagement
             Catch exp As Exception
                 exceptionMessage = String.Concat(Resources2.MessageStrings.AssignmentFailure(), groupName, Resources2.MessageStrings.Web004())
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.RequestLogSource(), Resources2.MessageStrings.AddUserFailureTitle(), exceptionMessage, exp.Message)
+            Finally
+                If ownsProxy AndAlso Not Web Is Nothing Then
+                    Web.Dispose()
+                End If
             End Try
 
         End Sub
