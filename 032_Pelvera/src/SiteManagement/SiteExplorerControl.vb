@@ -689,6 +689,7 @@ Public Class SiteExplorerControl
             Dim item As System.Windows.Forms.ListViewItem = ItemListView.FindItemWithText(DirectCast(sender, TextBox).Text, True, _searchStartIndex)
 
             If item IsNot Nothing Then
+                _searchStartIndex = If(item.Index + 1 < ItemListView.Items.Count, item.Index + 1, 0)
                 ItemListView.Focus()
                 item.Selected = True
                 ItemListView.Items(item.Index).Selected = True
@@ -1153,7 +1154,11 @@ Public Class SiteExplorerControl
             If position IsNot Nothing AndAlso Not _owner.PositionHistory.Contains(position) Then
                 Dim nextPageNode As ItemKey = New ItemKey(SPTreeNodeType.DownArrow)
                 nextPageNode.QX183(SPTreeNodeType.DownArrow)
-                _libraryNode.Expand()
+                If _treeView.IsHandleCreated Then
+                    _treeView.Invoke(New PagingUpdateDelegate(Sub() _libraryNode.Expand()))
+                Else
+                    _libraryNode.Expand()
+                End If
 
                 If Not _pagingStopped AndAlso Not _cancellationToken.IsCancellationRequested AndAlso _treeView.IsHandleCreated Then
                     ' Invoke is synchronous, so the arrow node is in the tree before the history
