@@ -120,6 +120,7 @@ Public Class SiteUrlResolver
                 strSiteUrl = GetSiteUrl(strUrl, objConnection)
             Catch outerEx As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.jws(), ResourceStrings.guj(), outerEx.Message, strSiteUrl, strUrl)
+                strSiteUrl = strUrl
             End Try
 
             _objSites = New Pelvera.SharePoint.Remoting.SiteManagement.Sites()
