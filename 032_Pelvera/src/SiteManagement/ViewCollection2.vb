@@ -235,6 +235,7 @@ Public Class ViewCollection2
             Try
                 ' Add views.
                 For Each view As ListView2 In views
+                    status = True
                     Try
                         viewDescriptor = New ViewDescriptor
                         For Each field As FieldDefinition In view.ViewFields
