@@ -321,6 +321,7 @@ Namespace SiteManagement
 			Catch ex As System.Exception
 				succeeded = False
 				ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.LogSource(), Resources2.MessageStrings.LogCategory(), ex.Message)
+				Throw
 			Finally
 				' The update runs only if building the descriptor succeeded. An exception thrown
 				' by the update call is not caught here and reaches the caller.
