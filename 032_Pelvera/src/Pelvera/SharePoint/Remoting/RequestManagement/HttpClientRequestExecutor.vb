@@ -53,8 +53,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 		End Sub
 
 		Public Overrides Sub Execute()
-			' Closing the request stream ends the body before the response is requested.
-			m_request.GetRequestStream().Close()
+			' When the caller never asked for the request stream, credentials are set up here and,
+			' for verbs that carry a body, an empty body is ended before the response is requested.
+			If Not m_credentialSetupDone Then
+				ClientRuntimeContext.SetupRequestCredential(m_clientRuntimeContext, m_request)
+				m_credentialSetupDone = True
+				If Not [String].Equals(m_request.Method, "GET", StringComparison.OrdinalIgnoreCase) AndAlso
+				   Not [String].Equals(m_request.Method, "HEAD", StringComparison.OrdinalIgnoreCase) Then
+					m_request.GetRequestStream().Close()
+				End If
+			End If
 			m_response = CType(m_request.GetResponse(), HttpWebResponse)
 		End Sub
 
