@@ -432,9 +432,9 @@ Friend Class ListMetadataOrganizer
                                 ' Families below 2 use the two-argument GetFastFolder. Later ones
                                 ' also pass the all-fields text and values.
                                 If sorce.ParentWeb.Version.Family < 2 Then
-                                    folder = ListMetaDataObj.sorce.GetFastFolder(.ItemName, .ItemUrl)
+                                    folder = sorce.GetFastFolder(.ItemName, .ItemUrl)
                                 Else
-                                    folder = ListMetaDataObj.sorce.GetFastFolder(.ItemName, .ItemUrl, .ListItemAllFieldsText, .ListItemAllFields)
+                                    folder = sorce.GetFastFolder(.ItemName, .ItemUrl, .ListItemAllFieldsText, .ListItemAllFields)
 
                                 End If
                                 RawValueCollection = New Dictionary(Of SPField, String)
