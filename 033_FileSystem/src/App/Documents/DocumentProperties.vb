@@ -65,6 +65,12 @@ Friend Class DocumentProperties
         ' Assign the FileName
         _FileName = sFileName
 
+        ' Clear the values read from any earlier file, keeping the same aggregate instances
+        vIso = False
+        ResetFields(SummaryAggregate)
+        ResetFields(AdvancedAggrgate)
+        CustomAggregate._customColl.Clear()
+
         ' _FileName must be assigned before OpenXmlPropertyReader, because the reader copies the
         ' name from this object at that point.
         Try
@@ -79,6 +85,19 @@ Friend Class DocumentProperties
             ' reading.
             Throw New Exception(ex.Message)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Set every public instance field of the aggregate back to its default value
+    ''' </summary>
+    Private Shared Sub ResetFields(ByVal target As Object)
+        For Each _Field As Reflection.FieldInfo In target.GetType().GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+            If _Field.FieldType.IsValueType Then
+                _Field.SetValue(target, Activator.CreateInstance(_Field.FieldType))
+            Else
+                _Field.SetValue(target, Nothing)
+            End If
+        Next
     End Sub
 
     ''' <summary>
