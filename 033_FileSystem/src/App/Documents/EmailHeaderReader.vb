@@ -15,7 +15,7 @@ Namespace App.Documents
 
                 objFileStream = New System.IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
 
-                ReDim aby(CInt(objFileStream.Length))
+                ReDim aby(CInt(objFileStream.Length) - 1)
                 objFileStream.Read(aby, 0, CInt(objFileStream.Length))
 
                 objFileStream.Dispose()
