@@ -705,7 +705,7 @@ Friend Class EmlReader
 
     ''' <summary>
     ''' Reads lines until one containing the boundary, then parses what follows as the next part.
-    ''' With an empty boundary nothing is skipped and the next line is read as a header. If the
+    ''' With an empty boundary there is no next part and nothing more is read. If the
     ''' stream ends first, ReadLine gives Nothing, TrimEnd throws and the catch below logs it, which
     ''' ends parsing.
     ''' </summary>
@@ -714,8 +714,8 @@ Friend Class EmlReader
             If Not String.IsNullOrEmpty(Boundary) Then
                 Do
                 Loop While Not ReadLine(sr.ReadLine()).TrimEnd.Contains(Boundary)
+                ReadMimePart(sr)
             End If
-            ReadMimePart(sr)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText756(), StringTable.LookupText773(), ex.Message)
         End Try
@@ -815,6 +815,7 @@ Friend Class EmlReader
                     _xmimeole = message.Headers.Get(StringTable.LookupText685())
                     _xunsent = message.Headers.Get(StringTable.LookupText754())
                     _priority = message.Headers.Get(StringTable.LookupText755())
+                    _subject = message.Subject
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText756(), StringTable.LookupText757(), StringTable.LookupText758(), ex.Message)
