@@ -66,6 +66,7 @@ Partial Friend Class FilePropertyReader
         thm = 6
         dxf = 7
         ico = 8
+        jpeg = 9
     End Enum
     ''' <summary>
     ''' Metafile File Formats
@@ -607,22 +608,22 @@ Partial Friend Class FilePropertyReader
             ' The extension is lowercased and its dot removed so it can be matched against enum
             ' member names. IsDefined compares names case-sensitively. For example, "Photo.JPG"
             ' gives ".JPG", then ".jpg", then "jpg", which matches ImageFileFormats.jpg. A file
-            ' with no extension gives "", and Remove(0, 1) on that throws.
-            If [Enum].IsDefined(GetType(ImageFileFormats), LCase(Path.GetExtension(filename)).Remove(0, 1)) Then
+            ' with no extension gives "", which matches no member.
+            If [Enum].IsDefined(GetType(ImageFileFormats), LCase(Path.GetExtension(filename)).TrimStart("."c)) Then
                 '   Reads the Image file
                 Return ReadImageSummary(filename)
             End If
             ' The checks run in order and the first match wins. The four enums share no names, so
             ' their order only matters if a name is added to two of them.
-            If [Enum].IsDefined((GetType(WmavFileFormats)), LCase(Path.GetExtension(filename)).Remove(0, 1)) Then
+            If [Enum].IsDefined((GetType(WmavFileFormats)), LCase(Path.GetExtension(filename)).TrimStart("."c)) Then
                 '   Reads the WMV AND WMA file
                 Return ReadWmaSummary(filename)
             End If
-            If [Enum].IsDefined((GetType(XmlFileFormats)), LCase(Path.GetExtension(filename)).Remove(0, 1)) Then
+            If [Enum].IsDefined((GetType(XmlFileFormats)), LCase(Path.GetExtension(filename)).TrimStart("."c)) Then
                 '   Reads the XML file
                 Return ReadPackageSummary(filename)
             End If
-            If [Enum].IsDefined((GetType(Mp3FileFormats)), LCase(Path.GetExtension(filename)).Remove(0, 1)) Then
+            If [Enum].IsDefined((GetType(Mp3FileFormats)), LCase(Path.GetExtension(filename)).TrimStart("."c)) Then
                 '   Reads the Mp3 file
                 Return ReadMp3Summary(filename)
             End If
@@ -643,8 +644,8 @@ Partial Friend Class FilePropertyReader
 
         Try
             ' Only XmlFileFormats members go to the package reader. Every other extension, and a
-            ' name with no extension (through the catch), takes the other paths.
-            If [Enum].IsDefined(GetType(XmlFileFormats), LCase(Path.GetExtension(filename)).Remove(0, 1)) Then
+            ' name with no extension, takes the other paths.
+            If [Enum].IsDefined(GetType(XmlFileFormats), LCase(Path.GetExtension(filename)).TrimStart("."c)) Then
                 Return ReadPackageAdvancedProperties(filename)
             End If
             Return hy(filename)
@@ -823,7 +824,7 @@ Partial Friend Class FilePropertyReader
         ' Dictionary.Add throws on a repeated key. If any two lookup keys are equal, or any single
         ' property read fails, the whole call fails and nothing is returned.
         Dim objDictionary As IDictionary(Of String, Object) = New Dictionary(Of String, Object)
-        Dim expFile As ExifReader
+        Dim expFile As ExifReader = Nothing
         Try
             expFile = New ExifReader(filepath)
             objDictionary.Add(StringTable.LookupText390(), expFile.Artist)
@@ -1023,11 +1024,14 @@ Partial Friend Class FilePropertyReader
             objDictionary.Add(StringTable.LookupText580(), expFile.GPSLongitude)
             objDictionary.Add(StringTable.LookupText581(), expFile.GPSLatitude)
             objDictionary.Add(StringTable.LookupText582(), expFile.GpsIFDOffset)
-            ' Dispose comes after the last property read. No reads may be added after it.
-            expFile.Dispose()
             Return objDictionary
         Catch ex As Exception
             Throw New Exception(ex.Message)
+        Finally
+            ' Dispose comes after the last property read. No reads may be added after it.
+            If expFile IsNot Nothing Then
+                expFile.Dispose()
+            End If
         End Try
     End Function
 #End Region
@@ -1165,6 +1169,7 @@ Partial Friend Class FilePropertyReader
             objDictionary.Add(StringTable.LookupText361(), mp3Parse.genre)
             objDictionary.Add(StringTable.LookupText362(), mp3Parse.track)
             objDictionary.Add(StringTable.LookupText363(), mp3Parse.year)
+            mp3Parse.Dispose()
             Return objDictionary
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -1670,6 +1675,7 @@ Partial Friend Class FilePropertyReader
                 End If
             End If
             Dim propEnum As FileSystem.IEnumStatPropertyStorage = Nothing
+            Try
             hresult = propStorage.Enum(propEnum)
             If (hresult <> 0) Then
                 Throw New Exception(String.Format(StringTable.LookupText248(), hresult, _
@@ -1798,11 +1804,15 @@ Partial Friend Class FilePropertyReader
                     End Select
                 End If
             Loop While celtFetched <> 0
+            Finally
             ' The enumerator is released first, then the set storage and the property storage. All
             ' three are needed until the loop ends.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(propEnum)
+            If propEnum IsNot Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(propEnum)
+            End If
             System.Runtime.InteropServices.Marshal.ReleaseComObject(propertySetStorage)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(propStorage)
+            End Try
             Return fsPropertyHelper
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -1932,6 +1942,8 @@ Partial Friend Class FilePropertyReader
             ' &H9C9D, 40094 = &H9C9E and 40095 = &H9C9F. Keep the two in step.
             imageTagValues.ApplicationName = ( _
                 GetAsciiProperty(305, "")) 'Application name
+            imageTagValues.Title = _
+                GetUnicodeProperty(40091, "") 'Title
             ' Tags &H9C9B to &H9C9F hold little-endian UTF-16 text, hence GetUnicodeProperty. Tag
             ' 305 is plain ASCII text in TIFF, hence GetAsciiProperty.
             imageTagValues.Author = _
