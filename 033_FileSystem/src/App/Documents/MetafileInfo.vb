@@ -10,11 +10,14 @@ Friend Class MetafileInfo
     Private oAnsi As System.Text.ASCIIEncoding = CType(System.Text.Encoding.ASCII, System.Text.ASCIIEncoding)
     Private imgInfo As String = Nothing
     Public Sub New(ByVal Filename As String)
+        Dim loadedImage As System.Drawing.Image = Nothing
         Try
             ' A non-metafile image fails the cast; that failure is only logged, leaving objImage
             ' Nothing, so the members below then throw.
-            objImage = CType(System.Drawing.Image.FromFile(Filename), Metafile)
+            loadedImage = System.Drawing.Image.FromFile(Filename)
+            objImage = CType(loadedImage, Metafile)
         Catch ex As Exception
+            If loadedImage IsNot Nothing Then loadedImage.Dispose()
             ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText744(), StringTable.LookupText747() & ex.Message)
         End Try
     End Sub
