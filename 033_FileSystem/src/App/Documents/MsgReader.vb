@@ -795,9 +795,9 @@ Friend Class MsgReader
             Dim RawHeaderValue As String = headerLine.Substring(headerLine.IndexOf(":"c) + 1)
             If RawHeaderValue.TrimStart(" "c).Length > 0 Then
                 msg.Headers(name) = headerLine.Substring(headerLine.IndexOf(":"c) + 1).TrimStart(" "c)
-                ' The appended text comes from the header field, which holds the last line stored
-                ' by ReadHeader, not from headerLine.
-                msg.Headers(name) = Getheadervalue(msg.Headers, name) + StringTable.LookupText668() + header.TrimStart(ControlChars.Tab, " "c)
+                ' The header field is set to this line, as ReadHeader does for the lines that
+                ' follow.
+                ReadHeader(headerLine)
                 HeaderName = name
             End If
             ' This returns True even when the value is empty, so the caller's skip loop stops at
@@ -1003,6 +1003,7 @@ Friend Class MsgReader
 
                     'GetAttachmentNames
                     If information.Name.Contains(StringTable.LookupText648()) Then
+                        If substorage IsNot Nothing Then substorage.Dispose() : substorage = Nothing
                         substorage = rootStorage.OpenStorage(information.Name)
                         storageelements = substorage.Elements()
                         Dim attachEntry As String = String.Empty
@@ -1035,6 +1036,7 @@ Friend Class MsgReader
 
                     'Get Array Value
                     If information.Name.Contains(StringTable.LookupText652()) Then
+                        If substorage IsNot Nothing Then substorage.Dispose() : substorage = Nothing
                         substorage = rootStorage.OpenStorage(information.Name)
                         storageelements = substorage.Elements()
                         Dim dll As String = String.Empty
