@@ -27,6 +27,7 @@ Namespace App.Documents
         Public Sub New(ByVal filename As String)
             Dim zipFile As FileSystem.ZipFile = Nothing
             Dim fileStream As New FileStream(filename, FileMode.Open, FileAccess.Read)
+            Try
             'Open the package for reading.
             zipFile = FileSystem.ZipFile.ReadZipFile(fileStream)
 
@@ -59,6 +60,10 @@ Namespace App.Documents
                     Throw New Exception(ex.Message)
                 End Try
             End If
+            Finally
+                If Not zipFile Is Nothing Then zipFile.Dispose()
+                fileStream.Dispose()
+            End Try
         End Sub
 
         '
@@ -218,6 +223,8 @@ Namespace App.Documents
                         ' Read errors are logged, not thrown, so the properties may be partly
                         ' filled.
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText605, StringTable.LookupText616, StringTable.LookupText617 & ex.Message)
+                    Finally
+                        fileStream.Dispose()
                     End Try
                 End If
             Catch ex As Exception
