@@ -106,18 +106,18 @@ Namespace App.Documents
         ''' name of the tool used to create the PDF file. For example, "Adobe Page Maker 6.0."</remarks>
         Public Property Creator() As String
             Get
-                ' Unlike Author, Subject and Title, this validity check runs outside the Try. A
-                ' failure while reading Info here reaches the caller without being logged.
-                If CBool(IsValidValue(_Document.Info.Creator)) Then
-                    Try
+                ' As with Author, Subject and Title, this validity check runs inside the Try. A
+                ' failure while reading Info here is logged and "" is returned.
+                Try
+                    If CBool(IsValidValue(_Document.Info.Creator)) Then
                         Return _Document.Info.Creator
-                    Catch ex As Exception
-                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText598, ex.Message)
-                        Return ""
-                    End Try
-                Else
-                    Return StringTable.LookupTextDefault
-                End If
+                    Else
+                        Return StringTable.LookupTextDefault
+                    End If
+                Catch ex As Exception
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText598, ex.Message)
+                    Return ""
+                End Try
             End Get
             Set(ByVal Value As String)
                 _Document.Info.Creator = Value
@@ -267,7 +267,7 @@ Namespace App.Documents
                 End Try
             End Get
             Set(ByVal Value As String)
-                _Document.Info.Subject = Value
+                _Document.Info.Font = Value
             End Set
         End Property
 
@@ -354,7 +354,7 @@ Namespace App.Documents
                     Return _Document.PageLayout
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText376, ex.Message)
-                    Return ""
+                    Return Nothing
                 End Try
             End Get
             Set(ByVal Value As Document.PageLayoutTypes)
@@ -375,7 +375,7 @@ Namespace App.Documents
                     Return _Document.PageMode
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText377, ex.Message)
-                    Return ""
+                    Return Nothing
                 End Try
             End Get
             Set(ByVal Value As Document.PageModeTypes)
@@ -396,7 +396,7 @@ Namespace App.Documents
                     Return _Document.Pages.Count
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupTextPageCount, ex.Message)
-                    Return ""
+                    Return 0
                 End Try
             End Get
         End Property
@@ -407,7 +407,7 @@ Namespace App.Documents
                     Return _Document.Pages.Item(PageNum).Orientation
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LookupText378, ex.Message)
-                    Return ""
+                    Return Nothing
                 End Try
             End Get
         End Property
@@ -534,6 +534,8 @@ Namespace App.Documents
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Try
+                Dim disposableFile As IDisposable = TryCast(CObj(_file), IDisposable)
+                If disposableFile IsNot Nothing Then disposableFile.Dispose()
             Catch ex As Exception
                 Throw New Exception(ex.Message)
             End Try
@@ -544,7 +546,7 @@ Namespace App.Documents
         ''' </summary>
         Private Function IsValidValue(ByVal str As String) As Object
             Dim sourceConverted As String = String.Empty
-            If Not String.IsNullOrEmpty(sourceConverted) Then
+            If Not String.IsNullOrEmpty(str) Then
                 ' An ASCII round trip replaces every character outside 0 to 127 with "?".
                 Dim b() As Byte = System.Text.Encoding.ASCII.GetBytes(str)
                 sourceConverted = System.Text.Encoding.ASCII.GetString(b)
