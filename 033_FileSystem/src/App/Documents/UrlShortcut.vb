@@ -147,7 +147,7 @@ Namespace App.Documents
 
                 ' Trimming NUL characters lets the trailing zero byte count as an empty line, so
                 ' the section ends there or at its first blank line.
-                Do While Not String.IsNullOrEmpty(SetCurrentLine(reader.ReadLine()).TrimEnd(New Char))
+                Do While Not String.IsNullOrEmpty(SetCurrentLine(If(reader.ReadLine(), String.Empty).TrimEnd(New Char)))
                     If currentLine.Contains(StringTable.LookupText699()) Then
 
                         ' Lines starting with "=" give an empty key and are ignored. Example:
