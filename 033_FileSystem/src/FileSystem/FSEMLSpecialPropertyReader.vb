@@ -66,14 +66,14 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
             ' The whole file is read into memory in one go. In VB the array bound is the upper
             ' index, so a 10-byte file gives an 11-element buffer; the last element stays zero and
             ' appears as a trailing NUL char in the decoded text.
-            Dim fileStream As FileStream = New FileStream(Filename, FileMode.Open)
+            Dim fileStream As FileStream = New FileStream(Filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             Dim buffer As Byte() = New Byte(fileStream.Length) {}
             fileStream.Read(buffer, 0, fileStream.Length)
             fileStream.Dispose()
-            ' ASCII decoding turns every byte above 127 into '?', so non-ASCII header text reaches
-            ' the parser already replaced. ParseMessage must fill the header collection before the
+            ' The bytes are decoded as UTF-8, so non-ASCII header text reaches the parser as
+            ' characters. ParseMessage must fill the header collection before the
             ' parameterless GetHeaderValue copies it out and disposes the message.
-            ParseMessage(New StringReader(New String(Encoding.ASCII.GetChars(buffer))))
+            ParseMessage(New StringReader(New String(Encoding.UTF8.GetChars(buffer))))
             GetHeaderValue()
         Catch ex As Exception
             ' Any failure here is only logged. The caller still gets an instance, and every
@@ -108,7 +108,7 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
             Return _subject
         End Get
         Set(value As String)
-
+            _subject = value
         End Set
     End Property
     Public ReadOnly Property ReplyToAddress As String
@@ -519,12 +519,11 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
     Private Sub ParseRemainingmessage(mimeMail As StringReader)
         Try
             ' Only runs when the CC collection is still empty. The raw header is split on every
-            ' comma, and pieces that fail ValidateEmail are dropped without logging.
+            ' comma outside quotes, and pieces that fail ValidateEmail are dropped without logging.
             If (((_mailMessage.CC.Count = 0)) AndAlso
                 Not String.IsNullOrEmpty(_mailMessage.Headers(My.obsoleteKeyCc))) Then
                 Dim ccAddresses As String() =
-                        _mailMessage.Headers(My.obsoleteKeyCc).Split(
-                            New Char() {","c})
+                        Regex.Split(_mailMessage.Headers(My.obsoleteKeyCc), ",(?=(?:[^""]*""[^""]*"")*[^""]*$)")
                 For count As Integer = 0 To (ccAddresses.Length - 1)
                     If (ValidateEmail(ccAddresses(count))) Then
                         Dim ccMailAddress As System.Net.Mail.MailAddress =
@@ -542,7 +541,7 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
             If (_mailMessage.To.Count = 0 AndAlso
                 Not String.IsNullOrEmpty(_mailMessage.Headers(My.obsoleteKeyTo))) Then
                 Dim toAddresses As String() =
-                        _mailMessage.Headers(My.obsoleteKeyTo).Split(New Char() {","c})
+                        Regex.Split(_mailMessage.Headers(My.obsoleteKeyTo), ",(?=(?:[^""]*""[^""]*"")*[^""]*$)")
                 For count As Integer = 0 To (toAddresses.Length - 1)
                     If (ValidateEmail(toAddresses(count))) Then
                         Dim toMailAddress As System.Net.Mail.MailAddress =
@@ -622,11 +621,11 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
                                 _headerValue.Substring(_headerValue.IndexOf(":"c) + 1).TrimStart(
                                     New Char() {" "c})
                         Else
-                            ' Every My.dblquote in the value is removed, not only the surrounding
-                            ' pair.
+                            ' Every My.dblquote in the value is kept, so quoted parameters and
+                            ' display names stay intact.
                             _mailMessage.Headers(headerKey) =
                                 _headerValue.Substring(_headerValue.IndexOf(":"c) + 1).TrimStart(
-                                    New Char() {" "c}).Replace(My.dblquote, "")
+                                    New Char() {" "c})
                         End If
 
                     End If
@@ -677,6 +676,7 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
                         Dim mailAttachment As Attachment = New Attachment(New MemoryStream, contentType)
                         _mailMessage.Attachments.Add(mailAttachment)
                         contentType.Name = Nothing
+                        _mailMessage.Headers(My.contentType) = New ContentType().ToString()
                         ' Each further part is handled one recursion level deeper.
                         ParseMessageAttachments(mimeMail)
                     End If
@@ -689,6 +689,7 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
                         Dim mailAttachment As Attachment = New Attachment(New MemoryStream, contentType)
                         _mailMessage.Attachments.Add(mailAttachment)
                         contentType.Name = Nothing
+                        _mailMessage.Headers(My.contentType) = New ContentType().ToString()
                         ParseMessageAttachments(mimeMail)
                     End If
             End Select
@@ -822,6 +823,7 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
                     _xMimeOle = _mailMessage.Headers.Get(My.xMimeOle)
                     _xUnsent = _mailMessage.Headers.Get(My.xunsentKey)
                     _priority = _mailMessage.Headers.Get(My.priority)
+                    _subject = _mailMessage.Subject
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(My.eml, My.emlprtsdr, My.hdrval, ex.Message)
