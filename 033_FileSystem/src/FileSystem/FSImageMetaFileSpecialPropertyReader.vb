@@ -18,12 +18,15 @@ Namespace FileSystem
 #Region "Constructor"
 
         Public Sub New(ByVal Filename As String)
+            Dim loadedImage As System.Drawing.Image = Nothing
             Try
                 ' Image.FromFile reads the file and the cast fails for any image that is not a
                 ' metafile. Either failure is logged and not rethrown, so construction always
                 ' completes.
-                _image = CType(System.Drawing.Image.FromFile(Filename), System.Drawing.Imaging.Metafile)
+                loadedImage = System.Drawing.Image.FromFile(Filename)
+                _image = CType(loadedImage, System.Drawing.Imaging.Metafile)
             Catch ex As System.Exception
+                If loadedImage IsNot Nothing AndAlso _image Is Nothing Then loadedImage.Dispose()
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(FSResourceAnalysers.FSDImageMetaFile_StorageType, FSResourceAnalysers.FSDImaegMetaFileConstructorErrorCaption + ex.Message)
             End Try
         End Sub
