@@ -30,13 +30,13 @@ Class FSInternetShortcutPropertyReader
 		Try
 
 			'Creating the filestream
-			Dim fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
+			Using fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
 			' The bound is the file length, so the array holds one extra zero byte: a 10-byte file
 			' gives 11 elements. CInt overflows for files longer than Int32.MaxValue bytes.
 			Dim byteArray As Byte() = New Byte(CInt(fs.Length)) {}
 			fs.Read(byteArray, 0, CInt(fs.Length))
-			fs.Dispose()
 			ParseInternetShortcut(New StringReader(New String(Encoding.ASCII.GetChars(byteArray))))
+			End Using
 		Catch ex As Exception
 			' Any failure, including reaching end of input before the section header, surfaces as
 			' this one exception with a fixed message.
@@ -144,7 +144,7 @@ Class FSInternetShortcutPropertyReader
 			End While
 			' Stops at the first blank line. The extra zero byte ends the text, so trimming NUL
 			' lets a final line break read as blank.
-			While Not String.IsNullOrEmpty(ReadHeaderValue(mimeMail.ReadLine()).TrimEnd(New Char() {ControlChars.NullChar}))
+			While Not String.IsNullOrEmpty(ReadHeaderValue(If(mimeMail.ReadLine(), String.Empty).TrimEnd(New Char() {ControlChars.NullChar})))
 
 				If _headerValue.Contains(headerValueSeperator) Then
 
