@@ -29,11 +29,12 @@ Class FSMHTSpecialPropertyReader
 	''' <param name="Filename">Name of the Mht file</param>
 	Public Sub New(Filename As String)
 		Try
-			Dim fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
-			' As with shortcuts, the array has one trailing zero byte beyond the file length.
-			Dim byteArray As Byte() = New Byte(CInt(fs.Length)) {}
-			fs.Read(byteArray, 0, CInt(fs.Length))
-			fs.Dispose()
+			Dim byteArray As Byte()
+			Using fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
+				' As with shortcuts, the array has one trailing zero byte beyond the file length.
+				byteArray = New Byte(CInt(fs.Length)) {}
+				fs.Read(byteArray, 0, CInt(fs.Length))
+			End Using
 			ParseMessage(New StringReader(New String(Encoding.ASCII.GetChars(byteArray))))
 		Catch ex As Exception
 			' Any read or parse failure is replaced by this single exception with a fixed message.
