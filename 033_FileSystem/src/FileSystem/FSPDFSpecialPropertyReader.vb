@@ -96,17 +96,16 @@ Friend Class FSPDFSpecialPropertyReader
     Public Property Creator() As String
         Get
 
-            If IsValidvalue(_pdfDocument.Info.Creator) Then
-
-                Try
+            Try
+                If IsValidvalue(_pdfDocument.Info.Creator) Then
                     Return _pdfDocument.Info.Creator
-                Catch ex As Exception
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(TextStrings.FSPDFCTO, ex.Message)
-                    Return String.Empty
-                End Try
-            Else
-                Return ""
-            End If
+                Else
+                    Return ""
+                End If
+            Catch ex As Exception
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(TextStrings.FSPDFCTO, ex.Message)
+                Return String.Empty
+            End Try
 
         End Get
         Set(ByVal Value As String)
@@ -257,7 +256,7 @@ Friend Class FSPDFSpecialPropertyReader
             End Try
         End Get
         Set(ByVal value As String)
-            _pdfDocument.Info.Subject = value
+            _pdfDocument.Info.Font = value
         End Set
     End Property
 
@@ -604,7 +603,7 @@ Friend Class FSPDFSpecialPropertyReader
     ''' </summary>
     Private Function IsValidvalue(ByVal value As String)
         Dim str As String = String.Empty
-        If String.IsNullOrEmpty(str) = False Then
+        If String.IsNullOrEmpty(value) = False Then
             Dim a() As Byte = Text.Encoding.ASCII.GetBytes(value)
             str = Text.Encoding.ASCII.GetString(a)
         End If
