@@ -1080,6 +1080,7 @@ Namespace FileSystem
                 mydic.Add(My.Strings.ff_Genre, mp3Reader.genre)
                 mydic.Add(My.Strings.cfki_Track, mp3Reader.track)
                 mydic.Add(My.Strings.zad_Year, mp3Reader.year)
+                mp3Reader.Dispose()
                 Return mydic
             Catch ex As Exception
                 Throw New Exception(ex.Message)
@@ -1524,7 +1525,9 @@ Namespace FileSystem
                         Return myProperties
                     End If
                     Marshal.ReleaseComObject(PropSetStorage)
-                    Marshal.ReleaseComObject(PropertyStorage)
+                    If PropertyStorage IsNot Nothing Then
+                        Marshal.ReleaseComObject(PropertyStorage)
+                    End If
                     Return myProperties
                 End If
 
@@ -1755,7 +1758,7 @@ Namespace FileSystem
                 ' unreadable-file message.
                 _imageFile = Image.FromFile(filename)
                 Dim myProperty As FSProperties = New FSProperties()
-                ' Title is not read here, even though ImageTagNames defines it.
+                myProperty.Title = GetPropertyUniString(ImageTagNames.Title)
                 myProperty.ApplicationName = GetPropertyAsciiString(ImageTagNames.ApplicationName)
                 myProperty.Author = GetPropertyUniString(ImageTagNames.Author)
                 myProperty.Comments = GetPropertyUniString(ImageTagNames.Comments)
