@@ -38,8 +38,8 @@ Partial Friend Class FSWavSpecialPropertyReader
                 For i = 0 To Valuelen - 2
                     Dim UniChar As Short = _propertyReader.ReadInt16()
                     ' A code unit of 0x8000 or above reads as a negative Short, which
-                    ' Convert.ToChar rejects with an exception.
-                    UniCharBuffer(i) = Convert.ToChar(UniChar)
+                    ' ChrW maps back to the same code unit.
+                    UniCharBuffer(i) = ChrW(UniChar)
                 Next
 
                 Dim nullChar As Short = _propertyReader.ReadInt16()
@@ -267,7 +267,7 @@ Partial Friend Class FSWavSpecialPropertyReader
             Try
 
                 _openProperty = New FileStream(filename, FileMode.Open, FileAccess.Read)
-                _propertyReader = New BinaryReader(_openProperty)
+                _propertyReader = New BinaryReader(_openProperty, System.Text.Encoding.GetEncoding("iso-8859-1"))
 
                 ' The last 128 bytes hold the ID3v1 tag: 3 identifier, 30 title, 30 artist, 30
                 ' album, 4 year, 28 comment, 1 zero, 1 track, 1 genre. 3 + 90 + 4 + 28 + 3 = 128.
@@ -277,16 +277,17 @@ Partial Friend Class FSWavSpecialPropertyReader
                 Dim TrackData As Byte
                 Dim TotalIdentifier() As Char
 
-                ' The three identifier characters are read only to advance the reader. They are
-                ' not compared, so a file without a tag still yields values taken from its last
-                ' 128 bytes.
+                ' The three identifier characters must read TAG. A file without a tag leaves
+                ' every field at its initial value.
                 TotalIdentifier = Me._propertyReader.ReadChars(3)
+                If New String(TotalIdentifier) <> "TAG" Then
+                    Return
+                End If
 
                 Array.Resize(Of Char)(TotalIdentifier, 29)
 
-                ' BinaryReader decodes UTF-8 by default. Bytes above 127 can make ReadChars
-                ' consume a different number of bytes than characters requested, which shifts
-                ' every later field.
+                ' The reader decodes ISO-8859-1, one byte per character, so ReadChars consumes
+                ' exactly the number of bytes requested.
                 TotalIdentifier = Me._propertyReader.ReadChars(30)
 
                 ' Fields are zero-padded to their fixed width, so trailing null characters are
@@ -347,6 +348,8 @@ Partial Friend Class FSWavSpecialPropertyReader
             Catch ex As Exception
                 Throw New Exception(ex.Message)
             Finally
+                If Me._propertyReader IsNot Nothing Then Me._propertyReader.Close()
+                If Me._openProperty IsNot Nothing Then Me._openProperty.Close()
             End Try
         End Sub
 
