@@ -959,7 +959,6 @@ Namespace FileSystem
                 lineValue = mimemail.Substring(mimemail.IndexOf(":"c) + 1)
                 If lineValue.TrimStart(" "c).Length > 0 Then
                     _mailMessage.Headers(strkey) = mimemail.Substring(mimemail.IndexOf(":"c) + 1).TrimStart(" "c)
-                    _mailMessage.Headers(strkey) = GetHeaderValue(_mailMessage.Headers, strkey) + My.ResourceString.HeaderSeparator + _headerValue.TrimStart(ControlChars.Tab, " "c)
                     _key = strkey
                 End If
                 Return True
@@ -1217,6 +1216,10 @@ Namespace FileSystem
                             End Using
                         ElseIf (statStg.Name.Contains(My.ResourceString.Attachement)) Then
 
+                            If (Not view Is Nothing) Then
+                                view.Dispose()
+                                view = Nothing
+                            End If
                             view = stg.OpenStorage(statStg.Name)
                             ' Reassigning elements does not disturb the outer For Each, which
                             ' keeps the enumerator it took at loop start. From here on, elements
@@ -1251,6 +1254,10 @@ Namespace FileSystem
                             End Using
 
                         ElseIf (statStg.Name.Contains(My.ResourceString.RecipientMetaKey)) Then
+                            If (Not view Is Nothing) Then
+                                view.Dispose()
+                                view = Nothing
+                            End If
                             view = stg.OpenStorage(statStg.Name)
                             elements = view.Elements()
                             Dim recipientName As String = String.Empty
@@ -1557,7 +1564,7 @@ Namespace FileSystem
 
             Dim retVal As Date = Nothing
             'compare bytes, with low byte of stream as first, so little endian order
-            Dim dwYear As Integer = dateBytes(0) + 256 * (dateBytes(1) + 256 * (dateBytes(2) + 256 * dateBytes(3)))
+            Dim dwYear As Integer = BitConverter.ToInt32(dateBytes, 0)
             Dim dwHigh As Integer = dateBytes(4) + 256 * (dateBytes(5) + 256 * (dateBytes(6) + 256 * dateBytes(7)))
 
             Dim ft As New System.Runtime.InteropServices.ComTypes.FILETIME
