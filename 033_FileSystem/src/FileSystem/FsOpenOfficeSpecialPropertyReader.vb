@@ -138,7 +138,7 @@ Friend Class FSOpenOfficeSpecialPropertyReader
     Public Sub New(ByVal filename As String)
         Dim file As ZipFile = Nothing
 
-        Dim filestream As New FileStream(filename, FileMode.Open, FileAccess.Read)
+        Using filestream As New FileStream(filename, FileMode.Open, FileAccess.Read)
         file = ZipFile.ReadZipFile(filestream)
 
         If Not file Is Nothing Then
@@ -164,6 +164,7 @@ Friend Class FSOpenOfficeSpecialPropertyReader
                 Throw New Exception(ex.Message)
             End Try
         End If
+        End Using
     End Sub
 
 #End Region
