@@ -48,13 +48,14 @@ Class FsPackageSpecialPropertyReader
 
                     Me.OpenZipFile(file)
 
-                    file.Dispose()
-
                 Catch ex As Exception
                     ' Read errors are logged, not thrown, so the object still exposes whatever
                     ' listings were built.
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(FileSystemStrings.APP_XML_META_INF_TEXT, FileSystemStrings.FSPackageAppZipListingError, _
                     FileSystemStrings.FSPackageAppZipListingErrorMessage + ex.Message)
+                Finally
+                    If file IsNot Nothing Then file.Dispose()
+                    filestream.Dispose()
                 End Try
             End If
 
