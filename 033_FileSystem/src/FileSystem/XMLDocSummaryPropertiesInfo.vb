@@ -187,6 +187,8 @@ Friend Class XMLDocSummaryPropertiesInfo
                         End If
                     Catch ex As Exception
                         Throw New Exception(ex.Message)
+                    Finally
+                        fs.Dispose()
                     End Try
                 End If
             Catch ex As Exception
@@ -538,7 +540,7 @@ Friend Class FSXMLSummaryProperties
             kepsumm.Add(My.Resources.SummInfoAppName, _applicationName)
             kepsumm.Add(My.Resources.SummInfoCharCount, _characterCount)
             kepsumm.Add(My.Resources.SummInfoCreatedBy, _dateCreated)
-            kepsumm.Add(My.Resources.SummInfoKeywords, "")
+            kepsumm.Add(My.Resources.SummInfoKeywords, _keywords)
             kepsumm.Add(My.Resources.SummInfoLastAuth, _lastSavedBy)
             kepsumm.Add(My.Resources.SummInfoLastPrintDate, _dateLastPrinted)
             kepsumm.Add(My.Resources.SummInfolastSaveDate, _dateLastSaved)
