@@ -784,7 +784,7 @@ Public Class ScheduleTaskSettings
             objPelveraSchTaskMgr.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286"
             objJob = objPelveraSchTaskMgr.EditTask(strTaskName)
         Catch ex As Exception
-            If Runtime.InteropServices.Marshal.GetExceptionCode = 80070005 Then blnIsTaskAccessDenied = True
+            If Runtime.InteropServices.Marshal.GetHRForException(ex) = &H80070005 Then blnIsTaskAccessDenied = True
         Finally
             objJob = Nothing
             objPelveraSchTaskMgr = Nothing
