@@ -97,7 +97,7 @@ Namespace Pelvera.XPlica
       End Try
 
       'Check the current user group and the Share Point Admin group 
-      Result = (sharePointAdminGrpSID = UserSidStringValue)
+      Result = (Not String.IsNullOrEmpty(sharePointAdminGrpSID) AndAlso sharePointAdminGrpSID = UserSidStringValue)
       Return Result
     End Function
 
