@@ -144,7 +144,8 @@ Namespace ActivityLogExport
                 If (documentStream IsNot Nothing) Then
                     afterOpenWebBrowser.DocumentStream = documentStream
 
-                    afterOpenWebBrowser.Refresh()
+                    ' The browser reads the stream after this method returns, so it keeps the stream.
+                    documentStream = Nothing
                 Else
                     afterOpenWebBrowser.DocumentText = Strings2.DocumentMissingText
                 End If
@@ -154,8 +155,8 @@ Namespace ActivityLogExport
                 afterOpenWebBrowser.DocumentText = Strings2.DocumentErrorPrefix & ex.Message & Strings2.DocumentErrorSuffix
                 Logging.LogManager.GetLogger().WriteToLog(Strings2.LogSource, Strings2.DocumentLogContext, ex)
             Finally
-                ' The stream is closed on every path, whether the document loaded, the resource
-                ' was missing, or an exception was raised.
+                ' The stream is closed here unless it was handed to the browser, which reads it
+                ' after this method returns.
                 If (documentStream IsNot Nothing) Then
                     documentStream.Close()
                     documentStream.Dispose()
