@@ -153,10 +153,10 @@ Namespace ActivityLogExport
                                             e.AddRow(New Object() {"", sourceContentTypeName, destinationContentTypeName}, False, False, False, "")
                                         Next
                                     Catch ex As Exception
-                                        ' This error is only logged and adds no row, so the
-                                        ' content types section can end early without any mark in
-                                        ' the report.
+                                        ' This error is logged and written into the report, so a
+                                        ' content types section that ends early is marked.
                                         LogManager.GetLogger().WriteToLog(Strings2.LogCategory(), Strings2.LogSource(), Strings2.ContentTypesErrorText(), ex.Message)
+                                        e.AddRow(New Object() {Strings2.ContentTypesErrorText(), ex.Message}, True, False, False, "")
                                     Finally
                                         sourceContentType = Nothing
                                         destinationContentType = Nothing
@@ -197,7 +197,7 @@ Namespace ActivityLogExport
                                             e.AddRow(New Object() {"", sourceColumnText, destinationColumnText}, False, False, False, "")
                                         Next
                                     Catch ex As Exception
-                                        ' As with content types, a failure here is only logged,
+                                        ' Unlike content types, a failure here is only logged,
                                         ' and the list stops at the failing row.
                                         LogManager.GetLogger().WriteToLog(Strings2.LogCategory(), Strings2.LogSource(), Strings2.ColumnsErrorText(), ex.Message)
                                     Finally
