@@ -142,6 +142,7 @@ Partial Public Class ActivityLogReport
                                 ProgressReporter.Report(report.ProcessText, CInt((rowIndex / pageRowCount) * 100))
 
                                 If ProgressReporter.IsCancelled() Then
+                                    isOpen = False
                                     Exit While
                                 End If
                             End While
@@ -314,6 +315,7 @@ Partial Public Class ActivityLogReport
                             ProgressReporter.Report(report.ProcessText, CInt((rowIndex / pageRowCount) * 100))
 
                             If ProgressReporter.IsCancelled() Then
+                                isOpen = False
                                 Exit While
                             End If
                         End While
