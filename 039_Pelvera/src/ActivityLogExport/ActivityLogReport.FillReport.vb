@@ -67,8 +67,8 @@ Partial Public Class ActivityLogReport
             e.OnPrepare()
             ProgressReporter.SetAllowReportProcessMessage(True)
             If bDataAvailable = True And iTotalRows > 0 And Not dbRdr Is Nothing Then
-                ' The page loop ends when e.TotalRowCount reaches zero or a read error clears
-                ' bDataAvailable.
+                ' The page loop ends when e.TotalRowCount reaches zero, a read error clears
+                ' bDataAvailable, or the process is cancelled.
                 While e.TotalRowCount > 0 And bDataAvailable = True
                     Try
                         e.OnBeginPage()
@@ -110,8 +110,8 @@ Partial Public Class ActivityLogReport
                             ' rounds to even, giving 12.
                             ProgressReporter.ChangeProcessStatus(e.ProcessText, CType((oTotalRowCount / iTotalRows) * 100, Integer))
                             If ProgressReporter.IsProcessCancelled() Then
-                                ' This leaves only the row loop. The page loop carries on under
-                                ' its own condition.
+                                ' This leaves the row loop. The page loop checks the cancel again
+                                ' after the page is ended.
                                 Exit While
                             End If
                         End While
@@ -125,6 +125,9 @@ Partial Public Class ActivityLogReport
                         ' Every page that was begun is ended, even when reading it failed.
                         e.OnEndPage()
                     End Try
+                    If ProgressReporter.IsProcessCancelled() Then
+                        Exit While
+                    End If
                 End While
             Else
                 ' This covers a failed open, a zero row count and a missing reader.
@@ -248,7 +251,7 @@ Partial Public Class ActivityLogReport
                         Finally
                             e.OnEndPage()
                         End Try
-                        ' Unlike FillReport, a cancel here also leaves the page loop, so no
+                        ' As in FillReport, a cancel here also leaves the page loop, so no
                         ' further pages are begun.
                         If ProgressReporter.IsProcessCancelled() Then
                             Exit While
@@ -283,12 +286,11 @@ Partial Public Class ActivityLogReport
             ' The percentage is reported against e.ProcessText here, while FillReport switches to
             ' the finishing status text.
             ProgressReporter.ChangeProcessStatus(e.ProcessText, 100)
-            ' OnEnd sits inside the Try here, so it is skipped when an exception reaches the Catch
-            ' below.
-            e.OnEnd()
         Catch ex As Exception
             Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.LogWriterExceptionPrefix(), ExportWizard.Strings2.ErrorReadingActivityLogMessage(), (New Object() {ExportWizard.Strings2.FailedToMatchResource(), ExportWizard.Strings2.FailedToReadData(), ex.Message}))
         Finally
+            ' OnEnd sits in Finally, so it runs even when an exception reached the Catch above.
+            e.OnEnd()
             AppHost.GridHelper.ReleaseProcessMemory(IntPtr.Zero)
             ' The reader is closed before its connection.
             If Not dbRdr Is Nothing Then
