@@ -141,6 +141,7 @@ Partial Public Class ActivityLogReport
                     Loop
 
                 Else
+                    Try
                     Do While xRowCount < xPageRecords AndAlso xReportData.Read
                         xReport.AddRow(New Object() {IIf(xReportData.Item("SNO") Is DBNull.Value, "", xReportData.Item("SNO")), _
                                                IIf(xReportData.Item("Columns") Is DBNull.Value, "", xReportData.Item("Columns")), _
@@ -160,6 +161,11 @@ Partial Public Class ActivityLogReport
                             Exit Do
                         End If
                     Loop
+                    Catch ex As Exception
+                        ' A failed row is reported like in the paged branch, so OnEnd still runs.
+                        Logging.LogManager.GetLogger().WriteToLog(XPERTS_WRITE_TO_LOG, Strings2.hho(), XPERT_ERR_INSERTING_ROW, ex.Message)
+                        MessageBox.Show(CType(ProgressReporter.GetProcessWindow(), IWin32Window), ex.Message, xReport.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End Try
                 End If
             Else
                 xReport.AddRow(New Object() {"", NO_DATA_TEXT}, False, False, False, "")
