@@ -51,7 +51,7 @@ Partial Public Class ActivityLogReport : Inherits AppHost.ExportTaskBase
                 ' Cancel is set first, so the browser stays on the report page even if loading the
                 ' settings below throws.
                 e.Cancel = True
-                Dim xsMetadataMapping As New MetadataBrowserForm
+                Using xsMetadataMapping As New MetadataBrowserForm
                 ' Settings are reloaded from disk on every click. The path is built by plain
                 ' concatenation, so any separator must already be in ActivityLogPath or in the
                 ' file name.
@@ -64,9 +64,10 @@ Partial Public Class ActivityLogReport : Inherits AppHost.ExportTaskBase
                 ' WindowMemberName must return an IWin32Window, or the cast throws and the click
                 ' is only logged.
                 xsMetadataMapping.ShowDialog(CType(CallByName(CType(PageControl, ActivityPage).View, Strings2.WindowMemberName(), CallType.Get), IWin32Window))
+                End Using
             ElseIf e.Url.AbsolutePath = Strings2.MigrationMappingPage() OrElse e.Url.AbsolutePath = Strings2.BatchesMigrationMappingPage() Then
                 e.Cancel = True
-                Dim xsMigrationMapping As New MetadataBrowserForm
+                Using xsMigrationMapping As New MetadataBrowserForm
                 xsTempTaskSettings = TaskSettings.NewInstance(TaskName, TaskType, ActivityLogPath & Strings2.SettingsFileName())
                 xsTempTaskSettings.LoadSettings(True)
                 ' When the metadata file is missing, the user is told and no dialog opens.
@@ -83,10 +84,11 @@ Partial Public Class ActivityLogReport : Inherits AppHost.ExportTaskBase
                     MessageBox.Show(String.Format(Strings2.FileNotFoundFormat(), xsTempTaskSettings.Lookup.MetadataFile), _
                                     Strings2.MetadataMessageCaption(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
+                End Using
 
             ElseIf e.Url.AbsolutePath = Strings2.BatchUploadingPage() OrElse e.Url.AbsolutePath = Strings2.BatchesBatchUploadingPage() Then
                 e.Cancel = True
-                Dim xsMigrationMapping As New MetadataBrowserForm
+                Using xsMigrationMapping As New MetadataBrowserForm
                 xsTempTaskSettings = TaskSettings.NewInstance(TaskName, TaskType, ActivityLogPath & Strings2.SettingsFileName())
                 xsTempTaskSettings.LoadSettings(True)
                 xsMigrationMapping.ShowAllColumns = True
@@ -102,6 +104,7 @@ Partial Public Class ActivityLogReport : Inherits AppHost.ExportTaskBase
                     MessageBox.Show(String.Format(Strings2.FileNotFoundFormat(), xsTempTaskSettings.BatchOptions.BatchFileName), _
                                    Strings2.LookupMessageCaption(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
+                End Using
 
             End If
         Catch ex As Exception
