@@ -201,6 +201,7 @@ Partial Public Class ActivityLogReport
                 ' Sets the empty area below the rows to the window color, instead of the grid's
                 ' default workspace color.
                 contentView.BackgroundColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.Window)
+                GridHelper.LockWindowUpdate(IntPtr.Zero)
             Case Strings2.SettingsPageTitle()
                 Dim contentView As DataGridView = CType(CType(settingsPage, ActivityPage).ContentView, DataGridView)
                 ' LockWindowUpdate stops painting of the grid while columns are rebuilt. The call
