@@ -187,7 +187,7 @@ Partial Public Class ActivityLogReport2
                     ' Libraries in the settings with no matching result rows are counted here.
                     ' When there are none, the exported count is used instead. For example, 5
                     ' settings rows with 3 matched gives 2, and 3 rows with all 3 matched gives 3.
-                    ' This value fills the libraries row of the source statistics.
+                    ' The libraries row of the source statistics shows the total settings count.
                     totalWarnings = totalLibCount - totalLibCountSpecified
                     If totalWarnings <= 0 Then
                         totalWarnings = totalLibCountSpecified
@@ -198,7 +198,7 @@ Partial Public Class ActivityLogReport2
                     report.AddRow(New Object() {Strings2.SourceStatisticsHeader()}, True, False, False)
 
                     ' Add statistic rows to the report
-                    report.AddRow(New Object() {Strings2.LibrariesLabel(), totalWarnings}, False, False, False)
+                    report.AddRow(New Object() {Strings2.LibrariesLabel(), totalLibCount}, False, False, False)
                     report.AddRow(New Object() {Strings2.FoldersLabel(), totalFolderCount}, False, False, False)
                     report.AddRow(New Object() {Strings2.FilesLabel(), totalFileCount}, False, False, False)
                     report.AddRow(New Object() {Strings2.FileVersionsLabel(), totalfileVersionCount}, False, False, False)
