@@ -189,9 +189,10 @@ Partial Public Class ActivityLogReport2
                         If reader(Strings2.GetDateColumnName()) IsNot DBNull.Value Then Double.TryParse(reader(Strings2.GetDateColumnName()), dateValue)
                         If reader(Strings2.GetTimeColumnName()) IsNot DBNull.Value Then Double.TryParse(reader(Strings2.GetTimeColumnName()), timeValue)
                         If reader(Strings2.GetDurationColumnName()) IsNot DBNull.Value Then Double.TryParse(reader(Strings2.GetDurationColumnName()), durationValue)
-                        ' statusCode is not reset per row. A null status keeps the previous row's
-                        ' value, and an unparsable one sets it to 0, because TryParse writes 0
+                        ' statusCode is reset per row. A null status leaves it 0, and an
+                        ' unparsable one also sets it to 0, because TryParse writes 0
                         ' when it fails.
+                        statusCode = 0
                         If reader(Strings2.GetStatusCodeColumnName()) IsNot DBNull.Value Then Int32.TryParse(reader(Strings2.GetStatusCodeColumnName()), statusCode)
                         ' Only the last flag depends on the row, and it is True only for status
                         ' -5.
