@@ -81,7 +81,7 @@ Partial Public Class ActivityLogReport2
             If read And rowCount_Total > 0 And Not rd Is Nothing Then
                 If TypeOf e Is PageWriter Then
                     ' Each pass writes one page. Passes go on while the writer's TotalRowCount
-                    ' stays above 0 and no error has cleared read.
+                    ' stays above 0, no error has cleared read and the user has not cancelled.
                     Do While (e.TotalRowCount > 0 And read)
                         Try
                             e.OnBeginPage()
@@ -119,9 +119,9 @@ Partial Public Class ActivityLogReport2
                                 ' value with ties to even. Row 25 of a 200-row page is 12.5,
                                 ' reported as 12.
                                 ProgressReporter.SetProgress(e.ProcessText, CType(rowCount / rowCount_Total * 100, Int32))
-                                ' Exit While leaves only this page's inner loop, and OnEndPage
+                                ' Exit Do leaves the page loop as well, and OnEndPage
                                 ' still runs in Finally.
-                                If ProgressReporter.CancelProcess() Then Exit While
+                                If ProgressReporter.CancelProcess() Then Exit Do
                             End While
                         Catch ex As Exception
                             ' Clearing read stops further pages once Finally has closed this one.
@@ -270,7 +270,7 @@ Partial Public Class ActivityLogReport2
                             rowCount += 1
                             ProgressReporter.SetProgress(eve.ProcessText, CType(rowCount / totalRowCount * 100, Int32))
 
-                            If ProgressReporter.CancelProcess() Then Exit While
+                            If ProgressReporter.CancelProcess() Then Exit Do
                         End While
                     Catch ex As Exception
                         ' Clearing read ends the page loop after Finally closes the current page.
