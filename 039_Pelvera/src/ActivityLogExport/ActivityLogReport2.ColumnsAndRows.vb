@@ -23,7 +23,7 @@ Namespace ActivityLogExport
             Dim total As Long = 0
             Dim cmdtotal As OleDbCommand
             ' This becomes True only once the count and the reader are both ready. Later it turns
-            ' False when a page fails, which ends the paging loop.
+            ' False when a page fails or is cancelled, which ends the paging loop.
             Dim bStatus As Boolean = False
             Dim errorMessage As String = Strings2.ActivityErrorLog()
             Try
@@ -69,7 +69,7 @@ Namespace ActivityLogExport
                 ' here without touching a missing reader.
                 If bStatus = True And page > 0 And Not rs Is Nothing Then
                     ' Pages repeat while the writer still reports rows to place and no page has
-                    ' failed.
+                    ' failed or been cancelled.
                     Do While (e.TotalRowCount > 0 And bStatus = True)
                         Try
                             e.OnBeginPage()
@@ -110,9 +110,10 @@ Namespace ActivityLogExport
                                 ' example, 25 of 200 rows gives 12.5, which CInt rounds to even,
                                 ' so 12.
                                 ProgressReporter.ProgressChanged(e.ProcessText, CInt((intSiteCntr / page) * 100))
-                                ' Exit Do leaves only the row loop. OnEndPage still runs, and the
-                                ' outer loop tests its own condition again.
+                                ' Exit Do leaves only the row loop. OnEndPage still runs, and
+                                ' clearing bStatus ends the outer loop as well.
                                 If ProgressReporter.IsCancel() Then
+                                    bStatus = False
                                     Exit Do
                                 End If
                             Loop
