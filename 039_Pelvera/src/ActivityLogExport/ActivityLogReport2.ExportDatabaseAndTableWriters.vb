@@ -17,55 +17,58 @@ Namespace ActivityLogExport
                 ' stops the browser from navigating to the pseudo-URL.
                 If e.Url.AbsolutePath = "repairLookup" OrElse e.Url.AbsolutePath = "repairLookupX" Then
                     e.Cancel = True
-                    Dim lookupselect As New MetadataBrowserForm
-                    ' Settings are reloaded from the ~temp folder under ActivityLogPath on every
-                    ' click, so the dialog reflects what was last saved there, not in-memory
-                    ' state.
-                    ts = Pelvera.XPlica.Exporting.Model.TaskSettings.Load(TaskName, TaskType, ActivityLogPath & "\~temp")
-                    ts.SetUserView(True)
-                    lookupselect.Source = ts.GetInputView()
-                    lookupselect.HasTotalRowCount = True
-                    lookupselect.IsCompactView = True
-                    ' The owner window is read through a late-bound property get on the page's
-                    ' View. If that member is missing, the call throws at runtime and the error is
-                    ' only logged below.
-                    lookupselect.ShowDialog(CType(CallByName(CType(XPLicaApp, GridControls.ActivityPage).View, Strings2.hfb(), CallType.Get), IWin32Window))
+                    Using lookupselect As New MetadataBrowserForm
+                        ' Settings are reloaded from the ~temp folder under ActivityLogPath on every
+                        ' click, so the dialog reflects what was last saved there, not in-memory
+                        ' state.
+                        ts = Pelvera.XPlica.Exporting.Model.TaskSettings.Load(TaskName, TaskType, ActivityLogPath & "\~temp")
+                        ts.SetUserView(True)
+                        lookupselect.Source = ts.GetInputView()
+                        lookupselect.HasTotalRowCount = True
+                        lookupselect.IsCompactView = True
+                        ' The owner window is read through a late-bound property get on the page's
+                        ' View. If that member is missing, the call throws at runtime and the error is
+                        ' only logged below.
+                        lookupselect.ShowDialog(CType(CallByName(CType(XPLicaApp, GridControls.ActivityPage).View, Strings2.hfb(), CallType.Get), IWin32Window))
+                    End Using
                 ElseIf e.Url.AbsolutePath = "authenticateMapFile" OrElse e.Url.AbsolutePath = "authenticateMapFileX" Then
                     e.Cancel = True
-                    Dim metadataselect As New MetadataBrowserForm
-                    ts = Pelvera.XPlica.Exporting.Model.TaskSettings.Load(TaskName, TaskType, ActivityLogPath & "\~temp")
-                    ts.SetUserView(True)
-                    ' The metadata view is shown only if the metadata file exists. Otherwise the
-                    ' missing path is reported through the hfe format.
-                    If File.Exists(ts.Lookup.MetadataFile) Then
-                        ts.Lookup.FileName = ts.Lookup.MetadataFile
-                        ts.Lookup.SheetName = ts.Lookup.MetadataSheet
-                        metadataselect.Source = ts.Lookup
-                        metadataselect.HasTotalRowCount = True
-                        metadataselect.IsCompactView = False
-                        metadataselect.ShowDialog(CType(CallByName(CType(XPLicaApp, GridControls.ActivityPage).View, Strings2.hfb(), CallType.Get), IWin32Window))
-                    Else
+                    Using metadataselect As New MetadataBrowserForm
+                        ts = Pelvera.XPlica.Exporting.Model.TaskSettings.Load(TaskName, TaskType, ActivityLogPath & "\~temp")
+                        ts.SetUserView(True)
+                        ' The metadata view is shown only if the metadata file exists. Otherwise the
+                        ' missing path is reported through the hfe format.
+                        If File.Exists(ts.Lookup.MetadataFile) Then
+                            ts.Lookup.FileName = ts.Lookup.MetadataFile
+                            ts.Lookup.SheetName = ts.Lookup.MetadataSheet
+                            metadataselect.Source = ts.Lookup
+                            metadataselect.HasTotalRowCount = True
+                            metadataselect.IsCompactView = False
+                            metadataselect.ShowDialog(CType(CallByName(CType(XPLicaApp, GridControls.ActivityPage).View, Strings2.hfb(), CallType.Get), IWin32Window))
+                        Else
 
-                        MessageBox.Show(String.Format(Strings2.hfe(), ts.Lookup.MetadataFile), "XPlica", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    End If
+                            MessageBox.Show(String.Format(Strings2.hfe(), ts.Lookup.MetadataFile), "XPlica", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        End If
+                    End Using
                 ElseIf e.Url.AbsolutePath = "setupBatch" OrElse e.Url.AbsolutePath = "setupBatchX" Then
                     e.Cancel = True
-                    Dim batchControl As New MetadataBrowserForm
-                    ts = Pelvera.XPlica.Exporting.Model.TaskSettings.Load(TaskName, TaskType, ActivityLogPath & "\~temp")
-                    ts.SetUserView(True)
-                    If File.Exists(ts.BatchOptions.BatchFileName) Then
-                        ' Lookup is repointed at the batch file and sheet before the input view is
-                        ' taken.
-                        ts.Lookup.FileName = ts.BatchOptions.BatchFileName
-                        ts.Lookup.SheetName = ts.BatchOptions.BatchSheetName
+                    Using batchControl As New MetadataBrowserForm
+                        ts = Pelvera.XPlica.Exporting.Model.TaskSettings.Load(TaskName, TaskType, ActivityLogPath & "\~temp")
+                        ts.SetUserView(True)
+                        If File.Exists(ts.BatchOptions.BatchFileName) Then
+                            ' Lookup is repointed at the batch file and sheet before the input view is
+                            ' taken.
+                            ts.Lookup.FileName = ts.BatchOptions.BatchFileName
+                            ts.Lookup.SheetName = ts.BatchOptions.BatchSheetName
 
-                        batchControl.Source = ts.GetInputView()
-                        batchControl.HasTotalRowCount = True
-                        batchControl.IsCompactView = True
-                        batchControl.ShowDialog(CType(CallByName(CType(XPLicaApp, GridControls.ActivityPage).View, Strings2.hfb(), CallType.Get), IWin32Window))
-                    Else
-                        MessageBox.Show(String.Format(Strings2.hfe(), ts.BatchOptions.BatchFileName), "XPlica", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    End If
+                            batchControl.Source = ts.GetInputView()
+                            batchControl.HasTotalRowCount = True
+                            batchControl.IsCompactView = True
+                            batchControl.ShowDialog(CType(CallByName(CType(XPLicaApp, GridControls.ActivityPage).View, Strings2.hfb(), CallType.Get), IWin32Window))
+                        Else
+                            MessageBox.Show(String.Format(Strings2.hfe(), ts.BatchOptions.BatchFileName), "XPlica", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        End If
+                    End Using
                 End If
             Catch ex As Exception
                 ' Errors are logged only, and no message is shown to the user.
@@ -108,38 +111,59 @@ Namespace ActivityLogExport
                     ' The writer receives the connection string rather than conn, and it must be
                     ' disposed before the next table is created.
                     Dim mw As New MetadataTableWriter(Me, strConn.ToString())
-                    GenerateExportReport(mw)
-                    mw.Dispose()
+                    Try
+                        GenerateExportReport(mw)
+                    Finally
+                        mw.Dispose()
+                    End Try
 
                     cmd.CommandText = "create table RowGroupInfo (ID int identity, TableName string,SheetName string,DocID memo,RowID memo,GroupInfo memo)"
                     cmd.ExecuteNonQuery()
 
                     Dim bw As New BatchTableWriter(Me, strConn.ToString())
-                    ExportActivityLog(bw)
-                    bw.Dispose()
+                    Try
+                        ExportActivityLog(bw)
+                    Finally
+                        bw.Dispose()
+                    End Try
 
                     Dim pw As New PageWriter(Me, strConn.ToString())
-                    LoadFilteredRows(pw, True, True)
-                    pw.Dispose()
+                    Try
+                        LoadFilteredRows(pw, True, True)
+                    Finally
+                        pw.Dispose()
+                    End Try
 
                     Dim uw As New PageWriter(Me, strConn.ToString(), Strings2.her())
-                    LoadUnfilteredRows(uw)
-                    pw.Dispose()
+                    Try
+                        LoadUnfilteredRows(uw)
+                    Finally
+                        uw.Dispose()
+                    End Try
 
                     Dim aw As New PageWriter(Me, strConn.ToString(), Strings2.hes())
-                    LoadActivityReport(aw)
-                    pw.Dispose()
+                    Try
+                        LoadActivityReport(aw)
+                    Finally
+                        aw.Dispose()
+                    End Try
 
                     Dim pc As New PageCounter(Me, strConn.ToString())
-                    GenerateReport(pc, True, True, True, True)
-                    pc.Dispose()
+                    Try
+                        GenerateReport(pc, True, True, True, True)
+                    Finally
+                        pc.Dispose()
+                    End Try
 
                     cmd.CommandText = "create table RelationShip(ID int identity, DocumentName string, TableName string)"
                     cmd.ExecuteNonQuery()
 
                     Dim lw As New BatchTableWriter(Me, strConn.ToString(), Strings2.heu())
-                    ExportLibraryComparison(lw)
-                    lw.Dispose()
+                    Try
+                        ExportLibraryComparison(lw)
+                    Finally
+                        lw.Dispose()
+                    End Try
 
                 End If
                 ' This 100% step is reached only when every step above succeeded.
