@@ -109,6 +109,13 @@ Namespace ActivityLogExport
                 tableName = ResolveSheetName(connectionString, pageIndex)
                 pageIndex += 1
 
+                If (tableName = "") Then
+                    pageTable = Nothing
+                    pageAdapter = Nothing
+                    owner.StatusDisplay.SetBusy(False)
+                    Return
+                End If
+
                 connection = New System.Data.OleDb.OleDbConnection(connectionString)
                 connection.Open()
 
@@ -152,7 +159,9 @@ Namespace ActivityLogExport
                 owner.StatusDisplay.ShowProgress(Strings2.UpdatingStatusText, 100)
                 owner.StatusDisplay.SetBusy(True)
 
-                pageAdapter.Update(pageDataSet, Strings2.ReportTableName)
+                If (pageAdapter IsNot Nothing) Then
+                    pageAdapter.Update(pageDataSet, Strings2.ReportTableName)
+                End If
 
                 If (connection IsNot Nothing) Then
                     If (connection.State <> ConnectionState.Closed) Then
