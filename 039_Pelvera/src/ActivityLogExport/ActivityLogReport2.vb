@@ -367,7 +367,8 @@ Namespace ActivityLogExport
                 ' that case the browser shows a not-found message instead.
                 If Not stream Is Nothing Then
                     browser.DocumentStream = stream
-                    browser.Refresh()
+                    ' The browser reads the stream after navigation and owns it from here.
+                    stream = Nothing
                 Else
                     browser.DocumentText = Strings2.LogResourceNotFoundMessage()
                 End If
@@ -378,7 +379,7 @@ Namespace ActivityLogExport
                 Logging.LogManager.GetLogger().WriteToLog(Strings2.ModuleName(), Strings2.LoadActivityLog(), ex)
             Finally
                 ' The Finally block runs on both success and failure, so the stream is closed on
-                ' every path.
+                ' every path where the browser has not taken it.
                 If Not stream Is Nothing Then
                     stream.Close()
                     stream.Dispose()
