@@ -109,7 +109,7 @@ Public Class ColumnMappingForm
                     ElseIf String.Equals(Me.CboDestination.Text.Trim(), Strings2.GetModifiedDateText(), StringComparison.InvariantCultureIgnoreCase) Or String.Equals(Me.CboDestination.Text.Trim(), Strings2.GetCreatedDateText(), StringComparison.InvariantCultureIgnoreCase) Then
                         Me.CboSource.Visible = False
                         Me.TxtSource.Visible = False
-                        SpecifyDateTimePicker.CustomFormat = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern & CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+                        SpecifyDateTimePicker.CustomFormat = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern & " " & CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
                     Else
                         SetDefaultSourceText()
                         Me.CboSource.Visible = False
@@ -204,8 +204,8 @@ Public Class ColumnMappingForm
                 Me.CboSource.Visible = True
                 Me.TxtSource.Visible = False
                 Me.CboMetadataSource.Visible = False
-                ' The SharePoint combo text is restored only when the last saved source type was
-                ' SharePoint column.
+                ' The SharePoint combo text is restored only when the last saved or loaded source
+                ' type was SharePoint column.
                 If String.Equals(strSourceSelectedValue, Strings2.GetSharePointColumnText(), StringComparison.InvariantCultureIgnoreCase) Then
                     Me.CboSource.Text = strSoure
                 End If
@@ -283,7 +283,7 @@ Public Class ColumnMappingForm
                 disPOlItsname = CboDestination.Text.Trim
                 strSourceSelectedValue = CboSourceType.SelectedItem.ToString
                 If String.Equals(CboSourceType.SelectedItem.ToString, Strings2.GetValueText(), StringComparison.InvariantCultureIgnoreCase) Then
-                    If String.Equals(CboDestination.Text.Trim(), Strings2.GetTitleText(), StringComparison.InvariantCultureIgnoreCase) Then
+                    If String.Equals(CboDestination.Text.Trim(), Strings2.GetPropertyText(), StringComparison.InvariantCultureIgnoreCase) Then
                         strSoure = CboSource.SelectedItem.ToString
                     ElseIf String.Equals(CboDestination.Text.Trim(), Strings2.GetCreatedColumnText(), StringComparison.InvariantCultureIgnoreCase) Or String.Equals(CboDestination.Text.Trim(), Strings2.GetModifiedColumnText(), StringComparison.InvariantCultureIgnoreCase) Then
                         If String.Equals(CboSourceType.SelectedItem.ToString, Strings2.GetValueText(), StringComparison.InvariantCultureIgnoreCase) Then
@@ -480,6 +480,7 @@ Public Class ColumnMappingForm
             If blnSelected Then
                 strSoure = CType(IListFolderinvoker, IFormState).Source
                 strDestinatonSpecificDefaultSelectedValue = CType(IListFolderinvoker, IFormState).AlternateValue
+                strSourceSelectedValue = CType(IListFolderinvoker, IFormState).SourceType
                 ' Setting SelectedIndex fires the source type handler, which uses strSoure to fill
                 ' the source box and then clears it. An unknown type makes the index -1, and that
                 ' handler then fails on SelectedItem.
@@ -576,14 +577,14 @@ Public Class ColumnMappingForm
                             ocombobox.Items.Add(strListname)
                         End If
 
-                        If isMetadata AndAlso Not SPListItems.Contains(strListname) Then
+                        If ocombobox Is CboDestination AndAlso Not SPListItems.Contains(strListname) Then
 
                             SPListItems.Add(strListname)
-                        ElseIf Not isMetadata AndAlso Not oselectedSharepointColumns.Contains(strListname) Then
+                        ElseIf ocombobox IsNot CboDestination AndAlso Not oselectedSharepointColumns.Contains(strListname) Then
 
                             oselectedSharepointColumns.Add(strListname)
                         End If
-                        ocombobox.SelectedIndex = 0
+                        ocombobox.SelectedIndex = ocombobox.Items.IndexOf(strListname)
                     Next
                 End If
             End If
