@@ -64,6 +64,7 @@ Public Class CredentialsControl
         End Get
         Set(ByVal value As String)
             m_SelectedUserName = value
+            SelectCredential(UserNameComboBox, value)
         End Set
     End Property
 
@@ -179,6 +180,7 @@ Public Class CredentialsControl
         Dim objCredentialManagerForm As MetadataViewer.ProfileManagerForm
         objCredentialManagerForm = New MetadataViewer.ProfileManagerForm
         objCredentialManagerForm.ShowDialog(Me)
+        objCredentialManagerForm.Dispose()
         ' The dialog is modal; reloading afterwards shows the profiles added or removed there.
         LoadCredentials()
     End Sub
