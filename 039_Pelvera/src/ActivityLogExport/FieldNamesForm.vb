@@ -64,7 +64,7 @@ Public Class FieldNamesForm
     Public Function UpdateExistingType(ByVal first As DataGridView)
         Dim i As Integer = 0
         While i < first.Rows.Count
-            If (first.Item(0, i).Value.Equals(Me.FieldNameTextBox.Text)) Then
+            If (first.Item(0, i).Value.Equals(Me.FieldNameTextBox.Text.Trim())) Then
                 first.Item(1, i).Value = Me.FieldTypeComboBox.Text
                 Exit While
             End If
@@ -108,7 +108,7 @@ Public Class FieldNamesForm
                 If Not ContainsFieldName() Then
                     result = GridHasFieldName(Me.FieldNameTextBox.Text.Trim(), GridView)
                     If (result = False) Then
-                        Me.GridView.Rows.Add(New Object(1) {Me.FieldNameTextBox.Text, Me.FieldTypeComboBox.Text})
+                        Me.GridView.Rows.Add(New Object(1) {Me.FieldNameTextBox.Text.Trim(), Me.FieldTypeComboBox.Text})
                         Me.FieldNameTextBox.Text = ""
                         ' Resets the type to "Choice", the same default set when the form is
                         ' shown.
