@@ -53,7 +53,7 @@ Public Class FieldValueDialog
     ''' </summary>
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
         ' Check if the value field is empty.
-        If String.IsNullOrEmpty(ValueTextBox.Text.Trim("*"c, "!"c)) Then
+        If String.IsNullOrEmpty(ValueTextBox.Text.Trim().Trim("*"c, "!"c)) Then
             ' The value field is empty, show error message.
             MessageBox.Show(Strings2.GetEmptyValueMessage(), Text, _
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
