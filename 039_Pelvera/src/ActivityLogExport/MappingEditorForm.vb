@@ -252,7 +252,7 @@ Partial Public Class MappingEditorForm
 
                         SourceCombo.Visible = False
                         SourceTextBox.Visible = False
-                        SpecifyDateTimePicker.CustomFormat = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern & System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+                        SpecifyDateTimePicker.CustomFormat = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern & " " & System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
                         If String.Equals(metadatacolumnValue, Strings2.SpecificValueType(), StringComparison.InvariantCultureIgnoreCase) Then
                             ' CDate parses with the current culture, matching the
                             ' DateTime.ToString() used when saving. An unparsable value throws;
@@ -864,6 +864,7 @@ Partial Public Class MappingEditorForm
                 macroSelectionForm.SetParenthesis(MacroFieldParenthesis.RightSide)
 
                 If macroSelectionForm.ShowDialog() = DialogResult.OK Then
+                    SourceTextBox.Text = macroSelectionForm.GetSelectedMacroValues()
                 End If
             Catch ex As Exception
                 Logging.LogManager.GetLogger().WriteToLog(Strings2.FormName(), Strings2.MacroBuilderName(), ex.Message)
@@ -904,7 +905,7 @@ Partial Public Class MappingEditorForm
                         If Not cboName.Items.Contains(iKey) Then
                             cboName.Items.Add(iKey)
                         End If
-                        cboName.SelectedIndex = 0
+                        cboName.SelectedIndex = cboName.Items.IndexOf(iKey)
                     Next
 
                 End If
