@@ -269,22 +269,22 @@ Partial Public Class MappingSettingsForm
                     ' Only miscellaneous members are checked for duplicate keys; user and other
                     ' members are added every time.
                     If (Not lst.Items.ContainsKey(username)) Then
-                        item = lst.Items.Add(username, username, _
-                                                            0)
+                        item = DirectCast(lst.Invoke(New Func(Of ListViewItem)(Function() lst.Items.Add(username, username, _
+                                                            0))), ListViewItem)
                         ' lst must already have at least three groups, indexed 0 (misc), 1 (user)
                         ' and 2 (others).
                         lst.Invoke(New AddDataItem(AddressOf lst.Groups(0).Items.Add), New Object() {item})
                     End If
                 ElseIf treeResult.MemberKind = ItemCollectResult.MemberType.UserMember Then
-                    item1 = lst.Items.Add(treeResult.Name, treeResult.Name, _
-                                                    1)
+                    item1 = DirectCast(lst.Invoke(New Func(Of ListViewItem)(Function() lst.Items.Add(treeResult.Name, treeResult.Name, _
+                                                    1))), ListViewItem)
                     lst.Invoke(New AddDataItem(AddressOf lst.Groups(1).Items.Add), New Object() {item1})
                 Else
-                    item2 = lst.Items.Add(treeResult.Name, treeResult.Name, _
-                                                    1)
+                    item2 = DirectCast(lst.Invoke(New Func(Of ListViewItem)(Function() lst.Items.Add(treeResult.Name, treeResult.Name, _
+                                                    1))), ListViewItem)
                     lst.Invoke(New AddDataItem(AddressOf lst.Groups(2).Items.Add), New Object() {item2})
                 End If
-                ctrl_.processStatusUpdater.ShowProgress(Strings2.CODE_LOADING_TEXT, CType(((count / maxCount) * 100), Integer))
+                ctrl_.processStatusUpdater.ShowProgress(Strings2.CODE_LOADING_TEXT, CType(Math.Min(100, (count / maxCount) * 100), Integer))
             Catch ex As Exception
                 ' Only the message is logged and the exception is not rethrown, so later results
                 ' are still collected.
