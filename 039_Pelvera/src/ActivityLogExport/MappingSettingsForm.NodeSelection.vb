@@ -12,12 +12,13 @@ Namespace ActivityLogExport
         ''' <param name="sender"></param>
         ''' <param name="e">The selected tree node</param>
         Private Sub OnTreeNodeSelected(ByVal sender As Object, ByVal e As TreeViewEventArgs)
-            ' This branch takes any root node except Domain, Users and Permissions, and shows the
-            ' select-node page with editing disabled. Child nodes and those three roots go to the
-            ' Else branch.
+            ' This branch takes any root node except Domain, Users, Permissions, BCS and the column
+            ' store, and shows the select-node page with editing disabled. Child nodes and those
+            ' five roots go to the Else branch.
             If (Not String.Equals(e.Node.Text, Strings2.SETTINGS_Domain(), StringComparison.InvariantCultureIgnoreCase) AndAlso _
                  Not String.Equals(e.Node.Text, Strings2.SETTINGS_Users(), StringComparison.InvariantCultureIgnoreCase) AndAlso _
                     Not String.Equals(e.Node.Text, Strings2.SETTINGS_Permissions(), StringComparison.InvariantCultureIgnoreCase) AndAlso _
+                     e.Node.Index <> BcsNodeIndex AndAlso e.Node.Index <> ColumnStoreNodeIndex AndAlso _
                      e.Node.Parent Is Nothing) Then
 
                 DeleteNodeButton.Enabled = False
@@ -198,6 +199,7 @@ Namespace ActivityLogExport
                             ' Rows are keyed by source column plus source list URL. An option
                             ' whose pair already matches a row in the table is not added again.
                             For Each colOption As ColumnOptions In currentColumnOptions.columnOption.columns
+                                existingRow = Nothing
                                 For Each targetRow As DataRow In columnOptionTable.Rows
                                     If targetRow(Strings2.DESTINATION_SOURCE_COLUMN()) = colOption.sourceColumn AndAlso _
                                         targetRow(Strings2.DESTINATION_SOURCE_LIST_URL()) = colOption.SourceListUrl Then
