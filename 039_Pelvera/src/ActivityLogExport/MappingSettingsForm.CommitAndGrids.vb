@@ -147,9 +147,10 @@ Partial Public Class MappingSettingsForm
                             End If
                         Else
                             ' With no rows and hasPerm not set, the stored mapping is deleted and
-                            ' the method returns. ColumnDataStore.Save is not called on this path.
+                            ' the method returns. ColumnDataStore.Save is called on this path.
                             If uwvView.Rows.Count = 0 AndAlso Not hasPerm Then
                                 ColumnDataStore.DeleteUserPermmapping(selectedText)
+                                ColumnDataStore.Save()
                                 MessageBox.Show(Strings2.NoUserPermMappingsMessage(), Strings2.UserPermMappingTitle(), MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             End If
@@ -197,10 +198,12 @@ Partial Public Class MappingSettingsForm
                         columnCreationOptions.Save()
                         isModified = False
                     Case listTempOpt
-                        ' On an empty grid the in-memory template list is cleared but nothing is
-                        ' saved. isLduModified is still reset below on both paths.
+                        ' On an empty grid the selected template's list is cleared and saved.
+                        ' isLduModified is still reset below on both paths.
                         If Lsview.Rows.Count = 0 AndAlso Not hasPerm Then
+                            listOptionManager = Pelvera.XPlica.ListTemplateOptionsManager.Create(selectedText)
                             listOptionManager.Templates.MappedTemplates.Clear()
+                            listOptionManager.Save()
                             MessageBox.Show(Strings2.NoListTemplatesMessage(), Strings2.ListTemplatesTitle(), MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Else
                             listOptionManager = Pelvera.XPlica.ListTemplateOptionsManager.Create(selectedText)
@@ -265,8 +268,9 @@ Partial Public Class MappingSettingsForm
         Try
             UpsertSettingRow(sourceUser, destinationUser)
         Catch ex As Exception
-            ' Sets the same flag as the domain case, but nothing is logged.
+            ' Sets the same flag as the domain case and logs the error.
             isPerm = True
+            LogManager.GetLogger().WriteToLog(Strings2.LogSource(), Strings2.ModifyDomainLogContext(), ex.Message)
         End Try
     End Sub
 
