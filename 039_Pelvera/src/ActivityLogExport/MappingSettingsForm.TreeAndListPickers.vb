@@ -495,9 +495,9 @@ Partial Public Class MappingSettingsForm
                 list.Groups(5).Items.Add(row)
             Next
 
-            ' Visibility follows PrimaryGroups alone, so adding only secondary groups does not
-            ' make the list visible.
-            list.Visible = frmrecon.PrimaryGroups.Count > 0
+            ' Visibility follows the items added, so primary or secondary groups make the list
+            ' visible.
+            list.Visible = list.Items.Count > 0
             If isReloadParent Then
                 ContentHostPanel.Visible = Not list.Visible
             Else
@@ -569,18 +569,20 @@ Partial Public Class MappingSettingsForm
     Private Sub ReloadLists()
         'Check if there are no items to show
 
-        If loadedItemNames Is Nothing Or loadedItemNames.Count = 0 Then
+        If loadedItemNames Is Nothing OrElse loadedItemNames.Count = 0 Then
             processStatusUpdater.Run(Me, ExportWizard.Strings2.NoItemsTaskName(), Nothing)
         End If
 
         ItemsListView.Items.Clear()
         SelectionListView.Items.Clear()
 
-        For Each baseOption As String In loadedItemNames
-            ' Each name is used as both key and text, with no image (-1), in both lists.
-            ItemsListView.Items.Add(baseOption, baseOption, -1)
-            SelectionListView.Items.Add(baseOption, baseOption, -1)
-        Next
+        If loadedItemNames IsNot Nothing Then
+            For Each baseOption As String In loadedItemNames
+                ' Each name is used as both key and text, with no image (-1), in both lists.
+                ItemsListView.Items.Add(baseOption, baseOption, -1)
+                SelectionListView.Items.Add(baseOption, baseOption, -1)
+            Next
+        End If
 
         ItemsListView.Visible = ItemsListView.Items.Count > 0
         ' Each link label is visible only while its list is empty.
@@ -604,9 +606,10 @@ Partial Public Class MappingSettingsForm
     End Sub
 
     Private Sub LoadFirstRowIntoInputs(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
-        ' This always reads the first row of mappingTable, not the clicked cell's row. Column 0
+        ' This reads the clicked cell's row of mappingTable. Column 0
         ' goes to DetailTextBox and column 1 to SearchTextBox.
-        Dim dr As DataRow = mappingTable.Rows(0)
+        If e.RowIndex < 0 OrElse e.RowIndex >= mappingTable.Rows.Count Then Return
+        Dim dr As DataRow = mappingTable.Rows(e.RowIndex)
         If dr Is Nothing = False Then
             Dim oldCellValue As String = dr(0).ToString()
             Dim newCellValue As String = dr(1).ToString()
