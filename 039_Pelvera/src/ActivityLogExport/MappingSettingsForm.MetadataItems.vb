@@ -170,8 +170,8 @@ Partial Public Class MappingSettingsForm
     Private Sub UpdateListItem(ByVal itemName As String, ByVal optionText As String, ByVal valueText As String, ByVal isEdit As Boolean, ByVal alternateValue As String)
         Try
             If isEdit Then
-                ' Edit mode needs a selected entry. With none, Item(0) throws and the empty Catch
-                ' drops the change without a message.
+                ' Edit mode needs a selected entry. With none, Item(0) throws and the Catch logs
+                ' the error and shows it to the user.
                 Dim selectedItem As ListViewItem = MetadataListView.SelectedItems.Item(0)
                 selectedItem.SubItems(1).Text = optionText
                 selectedItem.SubItems(2).Text = valueText
@@ -218,7 +218,8 @@ Partial Public Class MappingSettingsForm
                 newItem.Selected = True
             End If
         Catch ex As Exception
-
+            LogManager.GetLogger().WriteToLog(Strings2.MetadataLogSource, "UpdateListItem", ex.Message)
+            MessageBox.Show(ex.Message, Strings2.WarningCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
