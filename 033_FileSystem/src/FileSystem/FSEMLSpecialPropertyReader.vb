@@ -715,16 +715,15 @@ Friend Class FSEMLSpecialPropertyReader : Implements IDisposable
     End Function
     ''' <summary>
     ''' With a known boundary, skips lines up to the next boundary line, then parses the header
-    ''' block that follows. With an empty boundary, the very next lines are read as headers.
+    ''' block that follows. With an empty boundary there is no next part and nothing more is read.
     ''' </summary>
     Private Sub ReadMailmessage(multipartBoundary As String, mailMessageReader As StringReader)
         Try
             If (Not String.IsNullOrEmpty(multipartBoundary)) Then
                 Do
                 Loop While Not ReadHeaderValue(mailMessageReader.ReadLine).TrimEnd().Contains(multipartBoundary)
+                ParseMessageAttachments(mailMessageReader)
             End If
-
-            ParseMessageAttachments(mailMessageReader)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(My.eml, My.readmsg, ex.Message)
         End Try
