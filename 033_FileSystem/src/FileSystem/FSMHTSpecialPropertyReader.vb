@@ -31,8 +31,8 @@ Class FSMHTSpecialPropertyReader
 		Try
 			Dim byteArray As Byte()
 			Using fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
-				' As with shortcuts, the array has one trailing zero byte beyond the file length.
-				byteArray = New Byte(CInt(fs.Length)) {}
+				' The array holds exactly the file's bytes, with no trailing zero byte.
+				byteArray = New Byte(CInt(fs.Length) - 1) {}
 				fs.Read(byteArray, 0, CInt(fs.Length))
 			End Using
 			ParseMessage(New StringReader(New String(Encoding.ASCII.GetChars(byteArray))))
