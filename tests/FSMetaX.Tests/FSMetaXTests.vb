@@ -332,6 +332,28 @@ Public Class FSMetaXTests
         reader.close()
     End Sub
 
+    <Fact>
+    Public Sub Mp3TagTitleWithAnAccentedLetterIsRead()
+        Dim mp3 As String = Path.Combine(_folder, "song.mp3")
+        Dim tag As String = "TAG" & "Café".PadRight(30, ChrW(0)) & "Ann".PadRight(30, ChrW(0)) & New String(ChrW(0), 30) &
+            "2020" & New String(ChrW(0), 28) & ChrW(0) & ChrW(1) & ChrW(0)
+        File.WriteAllBytes(mp3, New Byte(199) {}.Concat(System.Text.Encoding.GetEncoding(28591).GetBytes(tag)).ToArray())
+        Dim reader As New App.Documents.FilePropertyReader()
+        Dim summary As FileSystem.IFSSummaryProperties = reader.GetSummaryProperties(mp3)
+        Assert.Equal("Café", summary.Title)
+        Assert.Equal("Ann", summary.Author)
+        reader.close()
+    End Sub
+
+    <Fact>
+    Public Sub Mp3WithoutATagHasNoTitle()
+        Dim mp3 As String = Path.Combine(_folder, "untagged.mp3")
+        File.WriteAllBytes(mp3, Enumerable.Repeat(CByte(&H55), 300).ToArray())
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Equal("", reader.GetSummaryProperties(mp3).Title)
+        reader.close()
+    End Sub
+
 #End Region
 
 End Class
