@@ -354,6 +354,26 @@ Public Class FSMetaXTests
         reader.close()
     End Sub
 
+    <Fact>
+    Public Sub WmaTitleWithHangulLettersIsRead()
+        Dim wma As String = Path.Combine(_folder, "song.wma")
+        Dim title As Byte() = System.Text.Encoding.Unicode.GetBytes("한국" & ChrW(0))
+        Using writer As New BinaryWriter(File.Create(wma))
+            writer.Write(New Guid("75B22630-668E-11CF-A6D9-00AA0062CE6C").ToByteArray())
+            writer.Write(CLng(30 + 34 + title.Length))
+            writer.Write(1)
+            writer.Write(New Byte(1) {})
+            writer.Write(New Guid("75B22633-668E-11CF-A6D9-00AA0062CE6C").ToByteArray())
+            writer.Write(CLng(34 + title.Length))
+            writer.Write(CShort(title.Length))
+            writer.Write(New Byte(7) {})
+            writer.Write(title)
+        End Using
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Equal("한국", reader.GetSummaryProperties(wma).Title)
+        reader.close()
+    End Sub
+
 #End Region
 
 End Class
