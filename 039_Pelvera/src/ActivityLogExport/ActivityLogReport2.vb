@@ -143,6 +143,7 @@ Namespace ActivityLogExport
 
                     AppHost.GridHelper.gvUnLockNewControlAddRemoval(grdView)
                     grdView.BackgroundColor = Color.FromKnownColor(KnownColor.Window)
+                    AppHost.GridHelper.gvLockNewControlAddRemoval(IntPtr.Zero)
                 Case Strings2.LibraryComparison()
                     grdView = CType(m_comparisonView.ContentView, DataGridView)
                     AppHost.GridHelper.gvLockNewControlAddRemoval(grdView.Handle)
