@@ -580,6 +580,12 @@ Namespace ActivityLogExport
                 ' page uses index 0 and each later page uses the next index.
                 pageSheetName = ResolveRowValue(connectionString, pageIndex)
                 pageIndex += 1
+                If pageSheetName = "" Then
+                    targetTable = Nothing
+                    dataAdapter = Nothing
+                    owner.ProgressReporter.CanUpdateUI(False)
+                    Return
+                End If
                 ' Each page opens its own connection, and OnEndPage closes it after the update.
                 ' OnBeginPage and OnEndPage must therefore alternate, because a second OnBeginPage
                 ' replaces the open connection and adapter fields.
@@ -624,9 +630,11 @@ Namespace ActivityLogExport
                 owner.ProgressReporter.CanUpdateUI(True)
 
                 ' Update sends the rows added since Fill through InsertCommand, and only then is
-                ' the page connection closed. Calling this before OnBeginPage fails because
-                ' dataAdapter is not set.
-                dataAdapter.Update(targetDataSet, "Metadata")
+                ' the page connection closed. No adapter is set when the page's sheet could not
+                ' be created.
+                If dataAdapter IsNot Nothing Then
+                    dataAdapter.Update(targetDataSet, "Metadata")
+                End If
                 If connection IsNot Nothing Then
                     If connection.State <> ConnectionState.Closed Then
                         connection.Close()
