@@ -432,8 +432,8 @@ Namespace ActivityLogExport
 
                         ' Libraries without statistics are counted as the settings total minus the
                         ' exported ones. With 5 libraries and 3 exported this gives 2. With 3
-                        ' libraries and all 3 exported it gives 0, and the check below then shows
-                        ' 3 instead.
+                        ' libraries and all 3 exported it gives 0, and the check below then gives
+                        ' 3 instead. The libraries row of the source section shows the settings total.
                         overallLibraryCount = totalProcessingItems - exportedLibraryCount
                         'Added code to handle if overall library count shows 0 and exported library count shows greater than 0 value.
 
@@ -443,7 +443,7 @@ Namespace ActivityLogExport
 
                         processLogBase.AddRow(New Object() {Strings2.SummaryHeading})
                         processLogBase.AddRow(New Object() {Strings2.SourceHeading})
-                        processLogBase.AddRow(New Object() {Strings2.LibraryCountLabel, overallLibraryCount.ToString(Strings2.CountFormat)}, False, False, False)
+                        processLogBase.AddRow(New Object() {Strings2.LibraryCountLabel, totalProcessingItems.ToString(Strings2.CountFormat)}, False, False, False)
                         processLogBase.AddRow(New Object() {Strings2.TotalFoldersLabel, totalExportedFolders.ToString(Strings2.CountFormat)}, False, False, False)
                         processLogBase.AddRow(New Object() {Strings2.TotalFilesLabel, totalExportedFiles.ToString(Strings2.CountFormat)}, False, False, False)
                         processLogBase.AddRow(New Object() {Strings2.TotalFileVersionsLabel, totalExportedFileVersions.ToString(Strings2.CountFormat)}, False, False, False)
