@@ -643,9 +643,9 @@ Namespace Pelvera.XPlica.UIManagement
                             StrTotalSizeExported = (Math.Round(TotalSize / 1024, 1)).ToString(ComponentBaseName.DecimalPrecision) & ComponentBaseName.GBSizeSuffix
                         End If
 
-                        ' With 5 library rows and 3 of them processed, the total-lists row shows
-                        ' 2. When every library was processed the difference is 0, and the
-                        ' processed count, 5, is shown instead.
+                        ' With 5 library rows and 3 of them processed, this gives 2. When every
+                        ' library was processed the difference is 0, and the processed count, 5,
+                        ' is used instead. The total-lists row shows all library rows.
                         Dim notFound As Integer = LibraryCount - ProcessedLibraryCount
 
                         If notFound <= 0 Then
@@ -653,7 +653,7 @@ Namespace Pelvera.XPlica.UIManagement
                         End If
                         loader.AddRow(New Object() {ComponentBaseName.SourceStatisticsHeader}, True)
                         loader.AddRow(New Object() {ComponentBaseName.ListCountsHeader}, True)
-                        loader.AddRow(New Object() {ComponentBaseName.TotalListsFoundDescription, notFound})
+                        loader.AddRow(New Object() {ComponentBaseName.TotalListsFoundDescription, LibraryCount})
                         loader.AddRow(New Object() {ComponentBaseName.TotalFoldersFoundDescription, TotalFolders})
                         loader.AddRow(New Object() {ComponentBaseName.TotalFilesFoundDescription, TotalFiles})
                         loader.AddRow(New Object() {ComponentBaseName.TotalFileVersionsFoundDescription, TotalFileVersions})
