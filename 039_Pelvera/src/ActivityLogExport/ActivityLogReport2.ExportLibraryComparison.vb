@@ -123,6 +123,7 @@ Namespace ActivityLogExport
                                         ' Rows already added stay on the page, and the column
                                         ' section below still runs for this pair.
                                         LogManager.GetLogger().WriteToLog(Strings2.LogModuleName(), Strings2.LibraryComparisonLogName(), Strings2.ContentTypeErrorText(), ex.Message)
+                                        spReportInstance.AddRow(New Object() {Strings2.ContentTypeErrorText(), ex.Message}, True, False, False)
                                     Finally
                                         sourceContentType = Nothing
                                         destinationContentType = Nothing
