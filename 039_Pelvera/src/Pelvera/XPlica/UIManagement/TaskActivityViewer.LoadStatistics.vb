@@ -309,6 +309,7 @@ Namespace Pelvera.XPlica.UIManagement
                                         ' pair only. The columns section and the later pairs still
                                         ' load.
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(objConversion, errorMessage, eiitsot(), ex.Message)
+                                        loader.AddRow(New Object() {eiitsot(), ex.Message}, True, False, False, String.Empty)
                                     Finally
                                         sourceContentTypeRow = Nothing
                                         destouteContentTypeRow = Nothing
