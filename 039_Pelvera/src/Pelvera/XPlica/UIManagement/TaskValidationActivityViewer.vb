@@ -883,6 +883,7 @@ Namespace Pelvera.XPlica.UIManagement
                                         Next
                                     Catch ex As Exception
                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ComponentBaseName.Error, ComponentBaseName.BuildViewForTaskSettingsException, ComponentBaseName.ContentTypeSettingsException, ex.Message)
+                                        loader.AddRow(New Object() {ComponentBaseName.ContentTypeSettingsException, ex.Message}, True)
                                     Finally
                                         contentTypeSourceRow = Nothing
                                         contentTypeDestinationRow = Nothing
