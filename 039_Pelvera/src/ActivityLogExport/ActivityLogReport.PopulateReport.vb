@@ -263,6 +263,7 @@ Partial Public Class ActivityLogReport
                             Double.TryParse(DataReader(Strings2.fme()), Value)
                         End If
 
+                        ReturnCode = 0
                         If DataReader(Strings2.hhq()) IsNot DBNull.Value Then
                             Integer.TryParse(DataReader(Strings2.hhq()), ReturnCode)
                         End If
