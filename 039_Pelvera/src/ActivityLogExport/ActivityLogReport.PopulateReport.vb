@@ -280,13 +280,14 @@ Partial Public Class ActivityLogReport
             Else
                 args.AddRow(New Object() {"", Strings2.hhr()}, False, False, False, "")
             End If
-            ' Progress goes to 100 and OnEnd runs on every path, including after cancellation.
+            ' Progress goes to 100 on every path, including after cancellation.
             ProgressReporter.SetProgress(args.ProcessText, 100)
-            args.OnEnd()
 
         Catch ex As Exception
             LogManager.GetLogger().WriteToLog(Strings2.hfp(), Strings2.hho(), New Object() {Strings2.hhs(), Strings2.hgg(), ex.Message})
         Finally
+            ' OnEnd sits in Finally, so it runs even when an exception reached the Catch above.
+            args.OnEnd()
 
             ' This runs even when the export fails, so the progress display is always reset.
             GridHelper.ResetProgress(IntPtr.Zero)
