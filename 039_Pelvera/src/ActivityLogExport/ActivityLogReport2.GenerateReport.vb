@@ -221,11 +221,12 @@ Partial Public Class ActivityLogReport2
             End If
             ' Reported as complete after cancellation or a page error as well.
             ProgressReporter.UpdateProgress(writer.ProcessText, 100)
-            writer.OnEnd()
         Catch exportError As Exception
             ' Errors from the writer are logged only; no message box is shown here.
             Logging.LogManager.GetLogger().WriteToLog(Strings2.GetActivityReportErrorPrefixInLogFile(), Strings2.GetLogErrorType(), Strings2.GetExportActivitiesToExcelErrorInLogFile(), Strings2.GetGenerateReportMethodName(), exportError.Message)
         Finally
+            ' OnEnd sits in Finally, so it runs even when an exception reached the Catch above.
+            writer.OnEnd()
             AppHost.GridHelper.FlushMemory(IntPtr.Zero)
             ' The reader is closed before the connection it reads from.
             If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
