@@ -353,7 +353,7 @@ Namespace Pelvera.SharePoint.Remoting
 
 				Catch ex_soap As SoapException
 					ErrorLog.ActiveErrorLogWriter.WriteToLog("SPField", _
-					  "Update.", ex_soap.Detail.InnerText)
+					  "Update.", If(ex_soap.Detail IsNot Nothing, ex_soap.Detail.InnerText, ex_soap.Message))
 
 					Return False
 
@@ -524,8 +524,7 @@ Namespace Pelvera.SharePoint.Remoting
 						If length >= 1 Then
 							' The start offset advances by the full length, which skips the
 							' separator after each value.
-							encodedFieldsList.Insert(index, _
-								actualString.Substring(preStringLength, length - 1).Trim())
+							encodedFieldsList.Add(actualString.Substring(preStringLength, length - 1).Trim())
 						End If
 
 						preStringLength = preStringLength + length
