@@ -239,7 +239,7 @@ Public Class SPUtility
                 userName = associatedWeb.QueryUserName(CStr(userId))
                 If userName IsNot Nothing AndAlso userName <> String.Empty Then
                     result = result & userName & ";"
-                Else
+                ElseIf index + 1 < parts.Length Then
                     userName = parts(index + 1)
                     result = result & userName & ";"
                 End If
