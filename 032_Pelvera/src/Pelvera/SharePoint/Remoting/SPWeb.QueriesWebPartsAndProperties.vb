@@ -134,15 +134,15 @@ Partial Public Class SPWeb
     End Sub
 
     ''' <summary>
-    ''' Only the children of the first node are examined. An empty list, or a child without a "name"
-    ''' attribute, throws; the error is logged and the remaining children are skipped. Children with
-    ''' empty text keep their value.
+    ''' Only the children of the first node are examined. An empty list throws; the error is
+    ''' logged. A child without a "name" attribute is skipped. Children with empty text keep their
+    ''' value.
     ''' </summary>
     Public Shared Sub SetAttributeValueV3webparts(ByVal nodes As XmlNodeList, ByVal AttributeName As String, ByVal Value As String)
         Try
             If Not nodes(0).ChildNodes Is Nothing Then
                 For Each node As XmlNode In nodes(0).ChildNodes
-                    If Not node.Attributes Is Nothing Then
+                    If Not node.Attributes Is Nothing AndAlso Not node.Attributes("name") Is Nothing Then
                         If node.Attributes("name").Value.Equals(AttributeName) AndAlso Not node.InnerText.Equals(String.Empty) Then
                             node.InnerText = Value
                         End If
