@@ -415,7 +415,7 @@ Public Class SPUtility
         Try
             If nodes(0).ChildNodes IsNot Nothing Then
                 For Each childNode As XmlNode In nodes(0).ChildNodes
-                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
+                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name") IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
                         childNode.InnerText = Value
                         Exit For
                     End If
@@ -435,7 +435,7 @@ Public Class SPUtility
         Try
             If nodes(0).ChildNodes IsNot Nothing Then
                 For Each childNode As XmlNode In nodes(0).ChildNodes
-                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
+                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name") IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
                         result = childNode.InnerText
                         Exit For
                     End If
