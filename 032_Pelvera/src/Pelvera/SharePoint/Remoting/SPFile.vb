@@ -1243,7 +1243,9 @@ Partial Public Class SPFile
                             Case "User"
                                 listItemFieldValues = itemDetails.Item(oFile.InternalName)
                                 columnValue = String.Empty
-                                If String.Equals(oFile.InternalName, "Author", StringComparison.InvariantCultureIgnoreCase) Then
+                                If listItemFieldValues Is Nothing Then
+                                    columnValue = String.Empty
+                                ElseIf String.Equals(oFile.InternalName, "Author", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Author and Editor keep the numeric lookup ID. The user name
                                     ' is resolved from that ID, and the raw text from fileDetails
                                     ' is kept as the original value.
