@@ -179,13 +179,14 @@ Namespace SiteManagement
 
         Public Function GetRoleDefinition(ByVal roleName As String) As RoleDefinitionItem
             Dim roleItem As RoleDefinitionItem = Nothing
-            ' Any failure, including construction of the item, is swallowed without logging, and
-            ' the caller gets Nothing.
+            ' Any failure, including construction of the item, is logged, and the caller gets
+            ' Nothing.
             Try
                 Dim roleDefinition As Microsoft.SharePoint.Client.RoleDefinition = Connection.ModernCollector.GetRoleDefinition(Me, roleName)
                 Dim newItem As RoleDefinitionItem = New RoleDefinitionItem(Me, roleDefinition)
                 roleItem = newItem
             Catch ex As Exception
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.ClassName(), MessageStrings.ErrorMessage(), ex.Message)
             End Try
             Return roleItem
         End Function
@@ -403,7 +404,7 @@ Namespace SiteManagement
             Dim destinationFieldsFileName As String = [String].Concat(SiteUrl.Trim().TrimEnd("/"c), MessageStrings.Slash(), strTargetListUrl)
             Connection.ModernCollector.UploadFile(Me, strTargetListUrl, objStream)
 
-            Return False
+            Return True
         End Function
 
         Public Function IsFeatureActivated(ByVal strActivatedFeatureName As String, ByVal strSiteUrl As String) As Boolean
@@ -523,7 +524,7 @@ Namespace SiteManagement
                 Dim portion() As String = activatedFeatures.Split(CType(vbTab, Char))
                 Dim coreSharePoint As String = portion(0)
                 Dim publishingFeatures As String = ""
-                If activatedFeatures.Count > 1 Then
+                If portion.Length > 1 Then
                     publishingFeatures = portion(1)
                 End If
 
@@ -548,6 +549,8 @@ Namespace SiteManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.ClassName(), MessageStrings.ErrorLoadingFeaturesSoap(), SiteUrl, ex.Detail.InnerText)
             Catch exp As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MessageStrings.ClassName(), MessageStrings.ErrorLoadingFeatures(), SiteUrl, exp.Message)
+            Finally
+                objWebs.Dispose()
             End Try
 
         End Sub
@@ -575,6 +578,7 @@ Namespace SiteManagement
         Public Function TryRename(ByVal newName As String, ByVal oldName As String) As Boolean
             If Connection.ModernCollector.TryRename(Me, newName, oldName) Then
                 _defaultDomain = newName
+                Return True
             End If
             Return False
         End Function
