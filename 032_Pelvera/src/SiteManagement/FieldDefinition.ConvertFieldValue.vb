@@ -652,6 +652,7 @@ Partial Public Class FieldDefinition
             Case ResourceStrings.LinkedItemsFieldType()
                 typeFlag = "S"c
                 Dim linkedItems As New StringBuilder()
+                Dim linkedMessages As New StringBuilder()
                 Dim entries As String() = Nothing
                 value = value.Trim().TrimEnd("]"c).TrimStart("["c)
                 entries = System.Text.RegularExpressions.Regex.Split(value, ResourceStrings.LinkedItemsSplitPattern())
@@ -660,8 +661,8 @@ Partial Public Class FieldDefinition
                     If String.IsNullOrEmpty(entry) Then Continue For
 
                     ' message is cleared for each entry because the check before appending uses it
-                    ' to decide whether this entry is kept. After the loop it holds only the last
-                    ' entry's problems.
+                    ' to decide whether this entry is kept. After the loop it holds the problems
+                    ' of all entries.
                     message = String.Empty
                     Dim entryText = entry.Trim().TrimEnd("}"c).TrimStart("{"c)
                     Dim webId = String.Empty
@@ -789,7 +790,9 @@ Partial Public Class FieldDefinition
                         End If
                     End If
 
+                    linkedMessages.Append(message)
                 Next
+                message = linkedMessages.ToString()
                 ' The trailing comma is dropped and the entries are wrapped in brackets. If no
                 ' entry resolved, value keeps the input with its outer brackets stripped.
                 If Not String.IsNullOrEmpty(linkedItems.ToString()) Then
