@@ -129,9 +129,8 @@ Namespace SiteManagement
             Try
                 If (nodeList(0).ChildNodes IsNot Nothing) Then
                     For Each childNode As XmlNode In nodeList(0).ChildNodes
-                        If childNode.Attributes IsNot Nothing Then
-                            ' A child without this attribute throws here, which ends the whole
-                            ' scan through the catch.
+                        If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes(ResourceStrings.erq()) IsNot Nothing Then
+                            ' A child without this attribute is skipped.
                             If (childNode.Attributes(ResourceStrings.erq()).Value.Equals(nonSPName)) Then
                                 ' Only a child with non-empty text is replaced, and only the first
                                 ' match.
