@@ -345,7 +345,7 @@ namespace BdcFields {
                     // segment yet still moves the position.
                     a = Int32.Parse(string_array[i]);
                     if (a >= 1)
-                        secArray.Insert(i, secString.Substring(strPos, a - 1).Trim());
+                        secArray.Add(secString.Substring(strPos, a - 1).Trim());
                     strPos = strPos + a;
                 }
             } catch (Exception ex) {
