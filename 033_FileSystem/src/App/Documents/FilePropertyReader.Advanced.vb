@@ -33,6 +33,7 @@ Partial Friend Class FilePropertyReader
                 Return fsPropertyHelper
             End If
             Dim propEnum As FileSystem.IEnumStatPropertyStorage = Nothing
+            Try
             hresult = propStorage.Enum(propEnum)
             If hresult <> 0 Then
                 Throw New Exception(String.Format(StringTable.LookupText248(), hresult, Convert.ToString(hresult, 16), CType(hresult, FileSystem.StorageHResults).ToString()))
@@ -84,9 +85,13 @@ Partial Friend Class FilePropertyReader
                     End Select
                 End If
             Loop While celtFetched <> 0
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(propEnum)
+            Finally
+            If propEnum IsNot Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(propEnum)
+            End If
             System.Runtime.InteropServices.Marshal.ReleaseComObject(propertySetStorage)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(propStorage)
+            End Try
             Return fsPropertyHelper
         Catch ex As Exception
             Throw New Exception(ex.Message)
