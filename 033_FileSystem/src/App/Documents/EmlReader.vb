@@ -30,7 +30,7 @@ Friend Class EmlReader
     Public Sub New(ByVal Filename As String)
         Try
             Dim filestream As New FileStream(Filename, FileMode.Open, FileAccess.Read)
-            Dim byteArray(filestream.Length) As Byte
+            Dim byteArray(filestream.Length - 1) As Byte
             filestream.Read(byteArray, 0, filestream.Length)
             filestream.Dispose()
             Dim str As String
