@@ -312,6 +312,19 @@ Public Class FSMetaXTests
     End Sub
 
     <Fact>
+    Public Sub PhotoWithTheJpegExtensionIsReadAsAnImage()
+        Dim photo As String = Path.Combine(_folder, "photo.jpeg")
+        Using picture As New Bitmap(40, 30)
+            picture.Save(photo, ImageFormat.Jpeg)
+        End Using
+        Dim reader As New App.Documents.FilePropertyReader()
+        Dim special As IDictionary(Of String, Object) = reader.GetSpecialPropertiesInfo(photo)
+        Assert.NotNull(special)
+        Assert.Equal(40, special(DocStrings.LookupText526()))
+        reader.close()
+    End Sub
+
+    <Fact>
     Public Sub OfficeAndMailFilesAreReadWithoutFailing()
         Dim docx As String = Path.Combine(_folder, "letter.docx")
         WriteWordDocument(docx)
