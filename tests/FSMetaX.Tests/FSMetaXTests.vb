@@ -325,6 +325,17 @@ Public Class FSMetaXTests
     End Sub
 
     <Fact>
+    Public Sub ShortcutWithoutAFinalLineBreakIsRead()
+        Dim shortcut As String = Path.Combine(_folder, "site.url")
+        File.WriteAllText(shortcut, DocStrings.LookupText698() & vbCrLf & "URL=http://example.com/")
+        Dim reader As New App.Documents.FilePropertyReader()
+        Dim special As IDictionary(Of String, Object) = reader.GetSpecialPropertiesInfo(shortcut)
+        Assert.NotNull(special)
+        Assert.True(special.ContainsKey(DocStrings.LookupText312()))
+        reader.close()
+    End Sub
+
+    <Fact>
     Public Sub OfficeAndMailFilesAreReadWithoutFailing()
         Dim docx As String = Path.Combine(_folder, "letter.docx")
         WriteWordDocument(docx)
