@@ -335,6 +335,32 @@ Public Class FSMetaXTests
         reader.close()
     End Sub
 
+    ''' <summary>
+    ''' A package whose core properties entry (the reader's entry and element names) holds the
+    ''' given elements.
+    ''' </summary>
+    Private Shared Sub WritePackage(ByVal fileName As String, ByVal coreElements As String)
+        Using archive As New IO.Compression.ZipArchive(File.Create(fileName), IO.Compression.ZipArchiveMode.Create)
+            Using writer As New StreamWriter(archive.CreateEntry(DocStrings.LookupText030()).Open())
+                writer.Write("<core>" & coreElements & "</core>")
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SecondDocumentWithoutATitleDoesNotReportTheFirstOnesTitle()
+        Dim first As String = Path.Combine(_folder, "first.docx")
+        WritePackage(first, "<" & DocStrings.LookupText005() & ">Letter</" & DocStrings.LookupText005() & ">")
+        Dim second As String = Path.Combine(_folder, "second.docx")
+        WritePackage(second, "<" & DocStrings.LookupText007() & ">Ann</" & DocStrings.LookupText007() & ">")
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Equal("Letter", reader.GetSummaryProperties(first).Title)
+        Dim summary As Global.FileSystem.IFSSummaryProperties = reader.GetSummaryProperties(second)
+        Assert.Equal("Ann", summary.Author)
+        Assert.True(String.IsNullOrEmpty(summary.Title))
+        reader.close()
+    End Sub
+
     <Fact>
     Public Sub OfficeAndMailFilesAreReadWithoutFailing()
         Dim docx As String = Path.Combine(_folder, "letter.docx")
