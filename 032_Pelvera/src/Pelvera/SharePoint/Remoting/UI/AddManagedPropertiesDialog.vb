@@ -183,6 +183,7 @@ Public Class AddManagedPropertiesDialog
                     Me.gridView.Rows.Add(managedProperty.PropertyName, managedProperty.PropertyType)
                 End If
             Next
+            InitializeGridOption(Me, EventArgs.Empty)
             Me.gridView.Refresh()
             Me.RemoveButton.Enabled = Me.gridView.Rows.Count > 0
         Catch ex As Exception
