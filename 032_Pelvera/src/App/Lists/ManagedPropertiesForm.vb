@@ -138,6 +138,7 @@ Public Class ManagedPropertiesForm
                     MappingGrid.Rows.Add(New Object() {managedProperty.PropertyName, managedProperty.PropertyType})
                 End If
             Next
+            AddSearchSchema_Load(Me, EventArgs.Empty)
             MappingGrid.Refresh()
             RemoveButton.Enabled = MappingGrid.Rows.Count > 0
         Catch ex As Exception
