@@ -53,7 +53,6 @@ Public Class SPQueryControl
             For Each mySPQueryNode In FNode.Nodes
                 LoopSubNodes(mySPQueryNode, CType(objLoadNode, XmlElement))
             Next
-            MessageBox.Show(objLoadNode.OuterXml)
             Return objLoadNode.OuterXml
         Else
             Return String.Empty
@@ -279,6 +278,7 @@ Public Class SPQueryControl
         Dim XmlValue As String
         Dim [Operator] As QueryItem
         Dim OperatorName As String = String.Empty
+        Dim ValueType As String = "Text"
         valueString = String.Empty
         XmlValue = String.Empty
 
@@ -299,8 +299,9 @@ Public Class SPQueryControl
             If Field.Type = "DateTime" Then
                 valueString = CStr(Me.dtValue.Value.Date)
                 Dim selectedDate As DateTime = Me.dtValue.Value.Date
-                ' Month and day are not zero-padded; month 3 and day 5 end the value with "-3-5".
-                XmlValue = selectedDate.Year & "-" & selectedDate.Month & "-" & selectedDate.Day
+                ' Month and day are zero-padded; month 3 and day 5 end the value with "-03-05".
+                XmlValue = selectedDate.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
+                ValueType = "DateTime"
             ElseIf Field.Type = "Boolean" Then
                 valueString = Me.cmbBoolean.Text
                 XmlValue = valueString
@@ -322,9 +323,9 @@ Public Class SPQueryControl
         XmlElements = "<FieldRef Name=" & Pelvera.Windows.Application.Text.StringFormat.Quotes(FieldName) & "/>"
 
         If [Operator].Type = "Operator" Then
-            ' The value is always sent as Text whatever the field type. It is escaped here, while
+            ' The value is sent as DateTime for date fields and as Text otherwise. It is escaped here, while
             ' the display text keeps the raw input.
-            XmlElements = XmlElements & "<Value Type='Text'>" & System.Security.SecurityElement.Escape(XmlValue) & "</Value>"
+            XmlElements = XmlElements & "<Value Type='" & ValueType & "'>" & System.Security.SecurityElement.Escape(XmlValue) & "</Value>"
         End If
 
         XmlElements = "<" & OperatorName & ">" & XmlElements & "</" & OperatorName & ">"
@@ -364,6 +365,7 @@ Public Class SPQueryControl
         ' If SendRequest throws, the wait cursor and the flag are not reset.
         Cursor.Current = Cursors.WaitCursor
         ' Gather the field from the SharePoint
+        cboField.Items.Clear()
         Me.manager.SendRequest(RequestType.CollectField, Me, False, "")
         Cursor.Current = Cursors.Default
         isfieldLoaded = False
@@ -375,7 +377,7 @@ Public Class SPQueryControl
         ' Any other result type throws InvalidCastException here.
         Field = CType(result, RequestManagement.FieldRequestResult)
 
-        ' Items are never cleared, so loading fields again lists each field twice.
+        ' Items are cleared in LoadFields before each request, so each field is listed once.
         cboField.Items.Add(New QueryItem(Field.DisplayName, Field.InternalName, Field.Type))
     End Sub
 
