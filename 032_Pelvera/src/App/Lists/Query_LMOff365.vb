@@ -135,9 +135,9 @@ Partial Public Class Query_LMOff365
             If fldCaption.OpType = ResourceStrings.eta() Then
                 sValue = dtValue.Value.Date
                 dt = dtValue.Value.Date
-                ' Year, month and day are joined without zero padding, so month 3 appears as "3",
-                ' not "03". The caption uses sValue, the date converted to text by VB, instead.
-                sOperator = dt.Year & ResourceStrings.fgd() & dt.Month & ResourceStrings.fgd() & dt.Day
+                ' Year, month and day are joined with month and day zero-padded, so month 3 appears
+                ' as "03". The caption uses sValue, the date converted to text by VB, instead.
+                sOperator = dt.Year & ResourceStrings.fgd() & dt.Month.ToString("00") & ResourceStrings.fgd() & dt.Day.ToString("00")
             ElseIf fldCaption.OpType = ResourceStrings.jwi() Then
                 sValue = cmbBoolean.Text
                 sOperator = sValue
