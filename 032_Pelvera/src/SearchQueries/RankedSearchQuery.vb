@@ -59,7 +59,7 @@ Namespace SearchQueries
                 _queryBuilder.Append(ResourceStrings.RankedQueryStart())
                 _queryBuilder.Append(ResourceStrings.RankedQueryTextStart())
                 ' A Nothing search text concatenates as an empty string.
-                _queryBuilder.Append(_searchText + ResourceStrings.QueryTextEnd())
+                _queryBuilder.Append(System.Security.SecurityElement.Escape(_searchText) + ResourceStrings.QueryTextEnd())
                 _queryBuilder.Append(ResourceStrings.QueryContextEnd())
                 ' RankedQueryOptions sits between the context end and the start row. Moving it
                 ' changes where it lands in the packet.
