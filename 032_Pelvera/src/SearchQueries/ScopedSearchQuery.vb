@@ -38,7 +38,7 @@ Namespace SearchQueries
                 Else
                     ' The text is non-blank here and is wrapped between ScopedSearchTextStart and
                     ' ScopedTermEnd.
-                    _queryBuilder.Append(ResourceStrings.ScopedSearchTextStart() & _searchText & ResourceStrings.ScopedTermEnd())
+                    _queryBuilder.Append(ResourceStrings.ScopedSearchTextStart() & System.Security.SecurityElement.Escape(_searchText) & ResourceStrings.ScopedTermEnd())
                 End If
 
                 'Adds the result type for search
