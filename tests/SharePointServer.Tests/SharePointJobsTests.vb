@@ -245,6 +245,16 @@ Public Class SharePointJobsTests
     End Sub
 
     <Fact>
+    Public Sub Search_WithALessThanComparison_FindsTheStoredItemsThatMatch()
+        Dim manager As HttpRequestManager = _site.Windows()
+        Dim web As SPWeb = manager.Connect(_site.SiteUrl)
+        Dim query As New Search.FullTextSqlQuery(web, web.AssociatedSearchService) With {.QueryString = "Title LIKE '%budget%' AND Size < 100000000"}
+        Dim search As New SearchRequest(web.Url, query)
+        manager.SendRequest(RequestType.CollectSearchResult, search, False, "")
+        Assert.Equal({"Prepare budget"}, search.Found.Select(Function(r) r.Title))
+    End Sub
+
+    <Fact>
     Public Sub Search_WithoutAQuery_EndsWithNothingFound()
         Dim manager As HttpRequestManager = _site.Windows()
         Dim web As SPWeb = manager.Connect(_site.SiteUrl)
