@@ -53,6 +53,17 @@ Public Class AdvancedSearchQueryTests
     End Sub
 
     <Fact>
+    Public Sub SearchTuner_OpenedWithSavedRules_ShowsTheirScopeAndResults()
+        Dim rules As New SearchRules()
+        rules.searchScopeLevel = ScopeLevel.AllContentInIndex
+        rules.SearchEnumeration = SearchEnumerationLevel.All
+        Using dialog As New SearchTunerDialog(rules)
+            Assert.True(dialog.AllContentIndexOption.Checked)
+            Assert.True(dialog.AllResultsRadioButton.Checked)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RestQuery_KeepsValidRulesBesideAnUnreadableDate()
         Dim rules As New SearchRules()
         rules.searchScopeLevel = ScopeLevel.AllContentInIndex
