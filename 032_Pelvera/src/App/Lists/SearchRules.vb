@@ -117,8 +117,8 @@ Public Class SearchOptionsForm
 
     Private Sub SetSearchRulesToForm(ByVal rule As Pelvera.SharePoint.Remoting.UI.SearchRules)
         If Not rule Is Nothing Then
-            Dim searchScope As Boolean = CBool(IIf(CBool(rule.Scope), ScopeLevel.AllContentInIndex, ScopeLevel.CurrentSiteAndSubSite))
-            Dim searchEnumeration As Boolean = CBool(IIf(CBool(rule.SearchEnumeration), SearchEnumerationLevel.All, SearchEnumerationLevel.ItemsOnly))
+            Dim searchScope As Boolean = (rule.searchScopeLevel <> ScopeLevel.AllContentInIndex)
+            Dim searchEnumeration As Boolean = (rule.SearchEnumeration = SearchEnumerationLevel.All)
 
             Me.SearchCurrentSiteOption.Checked = searchScope
             Me.AllContentIndexOption.Checked = Not searchScope
