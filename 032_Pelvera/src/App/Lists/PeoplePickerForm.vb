@@ -54,6 +54,22 @@ Partial Public Class PeoplePickerForm
         End If
     End Sub
 
+    Private Sub UpdateRowCountLabel()
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf UpdateRowCountLabel))
+            Return
+        End If
+        If Me._multiSelect Then
+            RowCountLabel1.Text = PeopleListView.Items.Count & ResourceStrings.ItemsFoundSuffix()
+        Else
+            RowCountLabel2.Text = PeopleListView.Items.Count & ResourceStrings.ItemsFoundSuffix()
+        End If
+    End Sub
+
+    Private Sub ClearPeopleListViewSorter()
+        Me.PeopleListView.ListViewItemSorter = Nothing
+    End Sub
+
     Private Sub LoadSelectedItems()
         Dim x As ListViewItem
         ' The list is built once, on the first read of People. Later changes to PickerListView are
@@ -105,12 +121,12 @@ Partial Public Class PeoplePickerForm
             ' Adding reports percentages, so the marquee left on by a search is switched off.
             Me._processStatusUpdater.MarqueeStyle = False
             selectionCount = Me.PeopleListView.SelectedItems.Count
-            PickerListView.BeginUpdate()
+            PickerListView.Invoke(New MethodInvoker(AddressOf PickerListView.BeginUpdate))
 
             'Single implementation
             If Not Me._multiSelect Then
                 ' In single-select mode each add replaces the one entry.
-                PickerListView.Items.Clear()
+                PickerListView.Invoke(New MethodInvoker(AddressOf PickerListView.Items.Clear))
             End If
 
             For Each pickerItem As ListViewItem In Me.PeopleListView.SelectedItems
@@ -130,7 +146,7 @@ Partial Public Class PeoplePickerForm
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.PeoplePickerFormName(), ResourceStrings.AddSelectedPeople(), ex.Message)
         Finally
-            PickerListView.EndUpdate()
+            PickerListView.Invoke(New MethodInvoker(AddressOf PickerListView.EndUpdate))
         End Try
     End Sub
 
@@ -141,7 +157,7 @@ Partial Public Class PeoplePickerForm
             Me._processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.SearchingPeopleStatus())
             Me._processStatusUpdater.MarqueeStyle = True
             ' Cleared so arriving items are not re-sorted by a column chosen earlier.
-            Me.PeopleListView.ListViewItemSorter = Nothing
+            Me.PeopleListView.Invoke(New MethodInvoker(AddressOf ClearPeopleListViewSorter))
             siteClient = Me._context.Connection
             collectEvent = New PeopleCollector(Me)
             ' The collector passes the search text, site URL, result cap and principal type to the
@@ -160,7 +176,7 @@ Partial Public Class PeoplePickerForm
         Try
             Me._processStatusUpdater.MarqueeStyle = False
             selectionCount = Me.PickerListView.SelectedItems.Count
-            PickerListView.BeginUpdate()
+            PickerListView.Invoke(New MethodInvoker(AddressOf PickerListView.BeginUpdate))
             For Each y As ListViewItem In PickerListView.SelectedItems
                 PickerListView.Invoke(New RemoveItemDelegate(AddressOf PickerListView.Items.Remove), New Object() {y})
                 processedCounter += 1
@@ -171,7 +187,7 @@ Partial Public Class PeoplePickerForm
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.PeoplePickerFormName(), ResourceStrings.RemoveSelectedPeople(), ex.Message)
         Finally
-            PickerListView.EndUpdate()
+            PickerListView.Invoke(New MethodInvoker(AddressOf PickerListView.EndUpdate))
         End Try
     End Sub
 
@@ -367,6 +383,7 @@ Partial Public Class PeoplePickerForm
                         ' 0%. Worked example: 50 / 200 * 100 = 25.
                         Me._picker._processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.CollectingPeopleStatus(), CInt((CDbl(_serialNumber) / CDbl(total)) * 100))
                         Me._listView.Invoke(New AddItemDelegate(AddressOf Me._listView.Items.Add), New Object() {item})
+                        Me._picker.UpdateRowCountLabel()
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.PeopleCollector(), ResourceStrings.OnCollect(), ex.Message)
