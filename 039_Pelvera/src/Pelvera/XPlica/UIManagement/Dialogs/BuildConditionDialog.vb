@@ -120,18 +120,6 @@ Public Class BuildConditionDialog
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Try
             Dim isValid As Boolean = True
-            ' The stored rules are cleared and the conditions switched on before any validation.
-            ' If the live row then fails validation, the dialog stays open with the list empty
-            ' until a later OK succeeds. Rules are always rebuilt from scratch from the rows.
-            If _IsFolderQuery Then
-                _taskSettings.FolderMetadataRules.Clear()
-                _taskSettings.FolderRuleSettings.ApplyMigrationCondition = True
-                _taskSettings.FolderRuleSettings.MigrateIfRuleSatisfied = True
-            Else
-                _taskSettings.ItemMetadataRules.Clear()
-                _taskSettings.ItemRuleSettings.ApplyMigrationCondition = True
-                _taskSettings.ItemRuleSettings.MigrateIfRuleSatisfied = True
-            End If
             ' With no committed rows and an empty live property, nothing is rebuilt. The dialog
             ' closes with OK, the rule list stays empty and Query keeps its earlier value.
             If String.IsNullOrEmpty(cboProperty.Text) = False Or controlList.Count > 0 Then
@@ -164,7 +152,7 @@ Public Class BuildConditionDialog
                                     newRule.ModifiedDateValue = CType(ControlPanel.Controls.Item(Index + 6), ComboBox)
                                 End If
                             ElseIf (TypeOf (ControlPanel.Controls.Item(Index + 4)) Is System.Windows.Forms.ComboBox) Then
-                                If ControlPanel.Controls.Item(Index + 5).Name.Contains("cbBooleanValue") Then
+                                If ControlPanel.Controls.Item(Index + 4).Name.Contains("cbBooleanValue") Then
                                     newRule.BooleanValue = CType(ControlPanel.Controls.Item(Index + 4), ComboBox)
                                     newRule.DatePicker = CType(ControlPanel.Controls.Item(Index + 5), DateTimePicker)
                                     newRule.ModifiedDateValue = CType(ControlPanel.Controls.Item(Index + 6), ComboBox)
@@ -197,7 +185,7 @@ Public Class BuildConditionDialog
                                     newRule.ModifiedDateValue = CType(ControlPanel.Controls.Item(6), ComboBox)
                                 End If
                             ElseIf (TypeOf (ControlPanel.Controls.Item(4)) Is System.Windows.Forms.ComboBox) Then
-                                If ControlPanel.Controls.Item(5).Name.Contains("cbBooleanValue") Then
+                                If ControlPanel.Controls.Item(4).Name.Contains("cbBooleanValue") Then
                                     newRule.BooleanValue = CType(ControlPanel.Controls.Item(4), ComboBox)
                                     newRule.DatePicker = CType(ControlPanel.Controls.Item(5), DateTimePicker)
                                     newRule.ModifiedDateValue = CType(ControlPanel.Controls.Item(6), ComboBox)
@@ -214,6 +202,10 @@ Public Class BuildConditionDialog
                     End If
                 End If
                 If isValid Then
+                    ' The stored rules are cleared and the conditions switched on only once the
+                    ' live row is valid, so a failed OK followed by Cancel keeps them. Rules are
+                    ' always rebuilt from scratch from the rows.
+                    ResetStoredRules()
                     Dim Index As Integer = 0
                     For Each item As RuleInformation In controlList
                         ' A single rule gets no connector prefix. With several rules, each one
@@ -241,6 +233,8 @@ Public Class BuildConditionDialog
                     ' restored by OnLoad, which appends only user-defined fields.
                     _fieldInfoList.Clear()
                 End If
+            Else
+                ResetStoredRules()
             End If
             If isValid Then
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -250,6 +244,18 @@ Public Class BuildConditionDialog
             ' Any exception is only logged. The dialog stays open and no dialog result is set.
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ConditionDialog", "OK_Button_Click", ex.Message)
         End Try
+    End Sub
+
+    Private Sub ResetStoredRules()
+        If _IsFolderQuery Then
+            _taskSettings.FolderMetadataRules.Clear()
+            _taskSettings.FolderRuleSettings.ApplyMigrationCondition = True
+            _taskSettings.FolderRuleSettings.MigrateIfRuleSatisfied = True
+        Else
+            _taskSettings.ItemMetadataRules.Clear()
+            _taskSettings.ItemRuleSettings.ApplyMigrationCondition = True
+            _taskSettings.ItemRuleSettings.MigrateIfRuleSatisfied = True
+        End If
     End Sub
 
     ''' <summary>
@@ -451,7 +457,7 @@ Public Class BuildConditionDialog
                         End If
                     End If
 
-                ElseIf rule.PropertyValue.Text.Equals(SharePointSystemFields.Modified) Or rule.PropertyValue.Text.Equals(SharePointSystemFields.Created) Or rule.PropertyValue.Text.Equals(FieldTypes.DateTime) Then
+                ElseIf rule.PropertyValue.Text.Equals(SharePointSystemFields.Modified) Or rule.PropertyValue.Text.Equals(SharePointSystemFields.Created) Or rule.FieldType.Text.Equals(FieldTypes.DateTime) Then
                     rule.ConstantValue.Visible = False
                     rule.DatePicker.Visible = True
                     rule.ModifiedDateValue.Visible = False
@@ -514,7 +520,7 @@ Public Class BuildConditionDialog
             Else
                 LoadOperators(CType(sender, ComboBox))
             End If
-            tbValue.Text = String.Empty
+            If rules.Count > 0 Then rules.First().ConstantValue.Text = String.Empty Else tbValue.Text = String.Empty
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ConditionDialog", "OnSelectionChanged", ex.Message)
         End Try
@@ -639,9 +645,9 @@ Public Class BuildConditionDialog
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub OnTextChanged(ByVal sender As Object, ByVal e As EventArgs)
-        ' The branch depends on the live row's property text, not on which field-type box raised
-        ' the event.
-        If String.IsNullOrEmpty(cboProperty.Text) = False Then
+        ' The live row's type box with a property typed takes the first branch; a committed row's
+        ' type box is updated through its own controls below.
+        If Equals(sender, cbFieldType) AndAlso String.IsNullOrEmpty(cboProperty.Text) = False Then
             Dim fieldCollection = _fieldInfoList.Where(Function(comoboItem) comoboItem.FieldName.Equals(cboProperty.Text, StringComparison.InvariantCultureIgnoreCase)).[Select](Function(comoboItem) comoboItem)
             ' An unknown name in the live row is registered as a user-defined field, and the live
             ' property list is rebuilt to include it. It is also added to the task's
@@ -673,8 +679,8 @@ Public Class BuildConditionDialog
             End If
             LoadOperators(cboProperty)
         Else
-            ' With an empty live property, only a committed row's type box can have changed, and
-            ' that row is updated through its own controls.
+            ' A committed row's type box (or any type box with an empty live property) is looked up
+            ' among the committed rows, and that row is updated through its own controls.
             Dim rules As IEnumerable(Of RuleInformation) = controlList.Where(Function(row) Equals(sender, row.FieldType)).[Select](Function(row) row)
             If rules.Count > 0 Then
                 Dim rule As New RuleInformation()
@@ -701,7 +707,7 @@ Public Class BuildConditionDialog
                             rule.ModifiedDateValue.Items.Add(DialogCaptions.ReleativeToday)
                         End If
                     End If
-                ElseIf rule.PropertyValue.Text.Equals(SharePointSystemFields.Modified) Or rule.PropertyValue.Text.Equals(SharePointSystemFields.Created) Or rule.PropertyValue.Text.Equals(FieldTypes.DateTime) Then
+                ElseIf rule.PropertyValue.Text.Equals(SharePointSystemFields.Modified) Or rule.PropertyValue.Text.Equals(SharePointSystemFields.Created) Or rule.FieldType.Text.Equals(FieldTypes.DateTime) Then
                     rule.ConstantValue.Visible = False
                     rule.DatePicker.Visible = True
                     rule.ModifiedDateValue.Visible = False
@@ -720,7 +726,7 @@ Public Class BuildConditionDialog
                 If rule.PropertyValue.Text.Equals(SharePointSystemFields.Modified) = False And rule.PropertyValue.Text.Equals(SharePointSystemFields.Created) = False Then
                     rule.OperatorValue.Items.Remove(Operators.ModifiedDate)
                 End If
-                If rule.FieldType.Text.Equals(FieldTypes.Number) Or cboProperty.Text.Equals(SharePointSystemFields.Name) Or cboProperty.Text.Equals(SharePointSystemFields.Title) Or rule.FieldType.Text.Equals(FieldTypes.DateTime) Or rule.FieldType.Text.Equals(FieldTypes.Currency) Then
+                If rule.FieldType.Text.Equals(FieldTypes.Number) Or rule.PropertyValue.Text.Equals(SharePointSystemFields.Name) Or rule.PropertyValue.Text.Equals(SharePointSystemFields.Title) Or rule.FieldType.Text.Equals(FieldTypes.DateTime) Or rule.FieldType.Text.Equals(FieldTypes.Currency) Then
                     rule.OperatorValue.Items.Remove(Operators.Contains)
                     rule.OperatorValue.Items.Remove(Operators.DoesNotContain)
                 Else
@@ -1733,7 +1739,11 @@ Public Class BuildConditionDialog
             ' like the first row on load. The stored task rules stay as they are until OK rebuilds
             ' them.
             controlList.Clear()
+            Dim oldControls As Control() = ControlPanel.Controls.Cast(Of Control)().ToArray()
             ControlPanel.Controls.Clear()
+            For Each oldControl As Control In oldControls
+                oldControl.Dispose()
+            Next
             counter = 0
             AddRow()
         Catch ex As Exception
