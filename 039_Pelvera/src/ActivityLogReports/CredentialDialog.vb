@@ -56,12 +56,12 @@ Public Class CredentialDialog
 
     Public Property SelectedProfile() As String
         Get
-            ' Returns Nothing when no list entry is selected. Assigning a value does not change
-            ' what this returns.
+            ' Returns Nothing when no list entry is selected.
             Return ProfileList.SelectedItem
         End Get
         Set(ByVal value As String)
             defaultProfileName = value
+            SetProfileCredentials(ProfileList, value)
         End Set
     End Property
 
@@ -169,6 +169,7 @@ Public Class CredentialDialog
     Private Sub ProfileBrowseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
         Dim frmPass As New CollectRequests.SiteBrowserDialog()
         frmPass.ShowDialog(Me)
+        frmPass.Dispose()
         ' Reloaded after the dialog closes so the list matches the store at that point.
         PopulateProfiles()
     End Sub
