@@ -206,7 +206,7 @@ Partial Class ProgressForm
         '
         Me.ProcessPercentageLabel.AutoSize = True
         Me.ProcessPercentageLabel.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ProcessPercentageLabel.Location = New System.Drawing.Point(554, 86)
+        Me.ProcessPercentageLabel.Location = New System.Drawing.Point(470, 86)
         Me.ProcessPercentageLabel.Name = "lblProcessPercentage"
         Me.ProcessPercentageLabel.Size = New System.Drawing.Size(22, 13)
         Me.ProcessPercentageLabel.TabIndex = 4
