@@ -7,12 +7,12 @@ Partial Public Class PermissionsForm
     Implements Contracts.IDesignerSupport, Contracts.IEntryView, Contracts.IDestinationView
 
     ''' <summary>
-    ''' Top-level nodes whose text matches none of the listed names get the general mappings page,
-    ''' with all three add buttons disabled. Every other node enables them first and then narrows
-    ''' them below.
+    ''' Top-level nodes whose text matches none of the listed names, other than the table and target
+    ''' columns roots, get the general mappings page, with all three add buttons disabled. Every
+    ''' other node enables them first and then narrows them below.
     ''' </summary>
     Private Sub RefreshForSelectedNode(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
-        If (Not String.Equals(e.Node.Text, ReportStrings.cvu, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(e.Node.Text, ReportStrings.cvu, StringComparison.InvariantCultureIgnoreCase)) AndAlso Not String.Equals(e.Node.Text, ReportStrings.µк, StringComparison.InvariantCultureIgnoreCase) AndAlso e.Node.Parent Is Nothing Then
+        If (Not String.Equals(e.Node.Text, ReportStrings.cvu, StringComparison.InvariantCultureIgnoreCase) AndAlso Not String.Equals(e.Node.Text, ReportStrings.cvu, StringComparison.InvariantCultureIgnoreCase)) AndAlso Not String.Equals(e.Node.Text, ReportStrings.µк, StringComparison.InvariantCultureIgnoreCase) AndAlso e.Node.Index <> tableNodeIndex AndAlso e.Node.Index <> targetColumnsNodeIndex AndAlso e.Node.Parent Is Nothing Then
             btnAddUserMapping.Enabled = False
             btnAddAtrributeMapping.Enabled = False
             btnAddPermissionMapping.Enabled = False
@@ -166,7 +166,7 @@ Partial Public Class PermissionsForm
                         ' Options are merged by the pair of source column and source list URL. A
                         ' column whose pair already has a row is not added a second time.
                         For Each column In columnOptionsMapping.columnOption.columns
-                            Dim ColumOptionRow As DataRow
+                            Dim ColumOptionRow As DataRow = Nothing
                             For Each r As DataRow In DtGridColumOptionPairsList.Rows
                                 If r.Item(ReportStrings.dfe) = column.sourceColumn AndAlso r.Item(ReportStrings.dfc) = column.SourceListUrl Then
                                     ColumOptionRow = r
