@@ -139,10 +139,11 @@ Partial Public Class PermissionsForm
                                 Return
                             End If
                         Else
-                            ' ClearColumns removes the columns of this mapping, and the method
-                            ' returns before MappingData.SaveSettings is called.
+                            ' ClearColumns removes the columns of this mapping, and
+                            ' MappingData.SaveSettings stores that before the method returns.
                             If (importColumnsGrid.Rows.Count = 0 AndAlso allowEmptyMapping = False) Then
                                 MappingData.ClearColumns(nodeName)
+                                MappingData.SaveSettings()
                                 MessageBox.Show(ReportStrings.SelectAtLeastOneMappingMessage(), ReportStrings.ImportCaption(), MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Return
                             End If
@@ -190,6 +191,7 @@ Partial Public Class PermissionsForm
                     Case templateNodeIndex
                         If (templateGrid.Rows.Count = 0 AndAlso allowEmptyMapping = False) Then
                             listTemplateMapping.Templates.MappedTemplates.Clear()
+                            listTemplateMapping.SaveSettings()
                             MessageBox.Show(ReportStrings.NoTemplatesMessage(), ReportStrings.TemplatesCaption(), MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Else
                             listTemplateMapping = ListTemplateOptionsManager.GetInstance(nodeName)
@@ -200,8 +202,7 @@ Partial Public Class PermissionsForm
                             Next
                             listTemplateMapping.SaveSettings()
                         End If
-                        ' Cleared on both branches, including the empty-grid branch that does not
-                        ' call SaveSettings.
+                        ' Cleared on both branches, after each has called SaveSettings.
                         templateDirty = False
                 End Select
 
@@ -254,9 +255,9 @@ Partial Public Class PermissionsForm
         Try
             ModifyUserGridView_Helper(sourceUser, destinationUser)
         Catch ex As Exception
-            ' The failure is swallowed without logging and marks listDirty, not mappingDirty.
+            ' The failure is logged and marks listDirty, not mappingDirty.
             listDirty = True
-
+            LogService.GetInstance().WriteToLog(ReportStrings.UiLogSource(), ReportStrings.DomainEntryFailedMessage(), ex.Message)
         End Try
     End Sub
 
