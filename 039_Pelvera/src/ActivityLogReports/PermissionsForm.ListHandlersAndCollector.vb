@@ -261,8 +261,8 @@ Partial Public Class PermissionsForm
         End Sub
 
         Public Sub OnCollect(ByVal result As RequestResult) Implements IMemberCollectRequest.OnCollect
-            ' With total fixed at 1 the value reported is collectedCount * 100: 0 for the first
-            ' member, 100 for the second, 200 for the third.
+            ' With total fixed at 1 the value reported is collectedCount * 100, held at 100: 0 for
+            ' the first member, 100 for every later one.
             Dim total As Integer = 1
             ' collectedCount only grows for non-null results, so StartWork runs on every call
             ' until one result has been handled.
@@ -278,17 +278,18 @@ Partial Public Class PermissionsForm
                                 If userName.Contains(ReportStrings.DomainSeparator) Then userName = userName.Substring(userName.LastIndexOf(ReportStrings.DomainSeparator) + 1)
                             End If
                             ' Image 0 marks users; directory and site groups both use image 1.
-                            Dim userItem As ListViewItem = targetListView.Items.Add(userName, userName, 0)
-                            ' Invoke runs the group add on the thread that owns the list view.
+                            Dim userItem As ListViewItem = DirectCast(targetListView.Invoke(New Func(Of ListViewItem)(Function() targetListView.Items.Add(userName, userName, 0))), ListViewItem)
+                            ' Invoke runs the item and group adds on the thread that owns the list
+                            ' view.
                             targetListView.Invoke(New AddListViewItem(AddressOf targetListView.Groups(0).Items.Add), userItem)
                         ElseIf .Type = MemberCollectRequestResult.MemberType.AdGroup Then
-                            Dim adGroupItem As ListViewItem = targetListView.Items.Add(.UserName, .UserName, 1)
+                            Dim adGroupItem As ListViewItem = DirectCast(targetListView.Invoke(New Func(Of ListViewItem)(Function() targetListView.Items.Add(.UserName, .UserName, 1))), ListViewItem)
                             targetListView.Invoke(New AddListViewItem(AddressOf targetListView.Groups(1).Items.Add), adGroupItem)
                         Else
-                            Dim groupItem As ListViewItem = targetListView.Items.Add(.UserName, .UserName, 1)
+                            Dim groupItem As ListViewItem = DirectCast(targetListView.Invoke(New Func(Of ListViewItem)(Function() targetListView.Items.Add(.UserName, .UserName, 1))), ListViewItem)
                             targetListView.Invoke(New AddListViewItem(AddressOf targetListView.Groups(2).Items.Add), groupItem)
                         End If
-                        ownerForm.processStatusUpdater.Update(ReportStrings.CollectingMembersStatus, CInt(collectedCount / total * 100))
+                        ownerForm.processStatusUpdater.Update(ReportStrings.CollectingMembersStatus, CInt(Math.Min(100, collectedCount / total * 100)))
                     End With
                 Catch ex As Exception
                     ' Errors are logged per member and swallowed, so one bad entry does not stop
