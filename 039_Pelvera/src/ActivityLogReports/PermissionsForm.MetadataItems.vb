@@ -177,7 +177,7 @@ Partial Public Class PermissionsForm
     End Sub
     ''' <summary>
     ''' With updatePrevious set, this edits the selected row in place. Otherwise it appends a new
-    ''' row to group 2. Any exception, such as no selected item, is swallowed without a log entry.
+    ''' row to group 2. Any exception, such as no selected item, is logged and shown to the user.
     ''' </summary>
     Private Sub AddOrUpdateListItem(ByVal itemName As String, ByVal alternative As String, ByVal value As String, ByVal updatePrevious As Boolean, ByVal alternateValue As String)
         Try
@@ -210,7 +210,8 @@ Partial Public Class PermissionsForm
                 newItem.Selected = True
             End If
         Catch ex As Exception
-
+            LogService.GetInstance().WriteToLog(ReportStrings.MetadataLogSource(), "AddOrUpdateListItem", ex.Message)
+            MessageBox.Show(ex.Message, ReportStrings.EntryDialogTitle(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
     ''' <summary>
