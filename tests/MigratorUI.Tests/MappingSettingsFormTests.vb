@@ -195,6 +195,30 @@ Public Class MappingSettingsFormTests
         Assert.Equal("Contribute", pair.Destination)
     End Sub
 
+    ' The column store root of the same window: selecting it shows the column store page. (Its boxes are filled through
+    ' the reporter under a hidden key, a placeholder, so only the page is checked.)
+    <Fact>
+    Public Sub ColumnStoreRootShowsTheColumnStorePage()
+        Dim shown As TabPage = Nothing
+        Dim expected As TabPage = Nothing
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             expected = window.ColumnStoreTabPage
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(7)
+                                             shown = window.SettingsTabControl.TabPages.Cast(Of TabPage)().Single()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+
+        Assert.Same(expected, shown)
+    End Sub
+
     ' start → publish wizard → mapping templates page → its edit button; the window's own timer works the window.
     Private Shared Sub OpenTheWindowFromTheMappingTemplatesPage(ByVal windowTimer As Timer)
         Dim timer As New Timer With {.Interval = 200}
