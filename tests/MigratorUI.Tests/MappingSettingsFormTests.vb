@@ -219,6 +219,49 @@ Public Class MappingSettingsFormTests
         Assert.Same(expected, shown)
     End Sub
 
+    ' The column mapping dialog of the same window, a value for the property destination: the token picked in its list
+    ' is the mapping's source that Save writes into the template.
+    <Fact>
+    Public Sub PropertyDestinationValueSavesThePickedToken()
+        Pelvera.XPlica.MappingSettings.CreateInstance("Contoso columns", False).Save()
+        Dim dialogTimer As New Timer With {.Interval = 200}
+        AddHandler dialogTimer.Tick, Sub()
+                                         Dim dialog As ActivityLogExport.ColumnMappingForm = Application.OpenForms.OfType(Of ActivityLogExport.ColumnMappingForm)().SingleOrDefault()
+                                         If dialog Is Nothing Then Return
+                                         dialogTimer.Stop()
+                                         Try
+                                             dialog.CboDestination.Text = ExportWizard.Strings2.GetPropertyText()
+                                             dialog.CboSourceType.SelectedIndex = dialog.CboSourceType.FindStringExact(ExportWizard.Strings2.GetValueText())
+                                             dialog.CboSource.SelectedIndex = dialog.CboSource.FindStringExact(ExportWizard.Strings2.GetCurrentYearText())
+                                             dialog.SetValueButton.PerformClick()
+                                         Finally
+                                             dialog.Close()
+                                         End Try
+                                     End Sub
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(3).Nodes.Add("Contoso columns", "Contoso columns")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(3).Nodes(0)
+                                             dialogTimer.Start()
+                                             window.MappingAddButton.PerformClick()
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+        dialogTimer.Dispose()
+
+        Dim saved As Pelvera.XPlica.MappingSettings = Pelvera.XPlica.MappingSettings.Retrieve("Contoso columns")
+        Dim column As Pelvera.XPlica.MappingColumns = saved.ColumnMapping.columns.Single()
+        Assert.Equal(ExportWizard.Strings2.GetPropertyText(), column.Destination)
+        Assert.Equal(ExportWizard.Strings2.GetCurrentYearText(), column.Source)
+    End Sub
+
     ' start → publish wizard → mapping templates page → its edit button; the window's own timer works the window.
     Private Shared Sub OpenTheWindowFromTheMappingTemplatesPage(ByVal windowTimer As Timer)
         Dim timer As New Timer With {.Interval = 200}
