@@ -262,6 +262,47 @@ Public Class MappingSettingsFormTests
         Assert.Equal(ExportWizard.Strings2.GetCurrentYearText(), column.Source)
     End Sub
 
+    ' The list template page of the same window: a typed pair added and saved, then the grid cleared and saved again;
+    ' the template then holds no pair.
+    <Fact>
+    Public Sub ListTemplatePageClearedAndSavedLeavesTheTemplateEmpty()
+        Pelvera.XPlica.ListTemplateOptionsManager.Create("Contoso lists").Save()
+        Dim pairs As New List(Of Integer)
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(6).Nodes.Add("Contoso lists", "Contoso lists")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(6).Nodes(0)
+                                             window.ListComboBox.Text = "Announcements"
+                                             window.SiteComboBox.Text = "News"
+                                             window.AddTemplateButton.PerformClick()
+                                             window.EditNodeButton.PerformClick()
+                                             pairs.Add(Pelvera.XPlica.ListTemplateOptionsManager.Retrieve("Contoso lists").Templates.MappedTemplates.Count)
+                                             window.clearListMappingsButton.PerformClick()
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        ' The empty save's notice and the close's save question are answered (No where asked).
+        Dim messageTimer As New Timer With {.Interval = 100}
+        AddHandler messageTimer.Tick, Sub()
+                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                              Dim no As Button = open.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.No OrElse b.Text.Replace("&", "") = "No")
+                                              If no Is Nothing Then open.Close() Else no.PerformClick()
+                                          Next
+                                      End Sub
+        messageTimer.Start()
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+        messageTimer.Dispose()
+
+        Assert.Equal({1}, pairs)
+        Assert.Empty(Pelvera.XPlica.ListTemplateOptionsManager.Retrieve("Contoso lists").Templates.MappedTemplates)
+    End Sub
+
     ' start → publish wizard → mapping templates page → its edit button; the window's own timer works the window.
     Private Shared Sub OpenTheWindowFromTheMappingTemplatesPage(ByVal windowTimer As Timer)
         Dim timer As New Timer With {.Interval = 200}
