@@ -330,7 +330,7 @@ Partial Public Class MappingWizardForm
 
                     End If
 
-                    ddAllInsUI.processStatusUpdater.OnProcessStatusUpdate(TaskWizard.ResourceStrings.LoadingListsStatus, CInt(_count / i * 100))
+                    ddAllInsUI.processStatusUpdater.OnProcessStatusUpdate(TaskWizard.ResourceStrings.LoadingListsStatus, CInt(Math.Min(100, _count / i * 100)))
 
                 Catch ex As Exception
 
