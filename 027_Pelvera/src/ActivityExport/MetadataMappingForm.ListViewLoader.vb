@@ -114,23 +114,22 @@ Namespace ActivityExport
                                     spObjectName = spObjectName.Substring(spObjectName.IndexOf(TaskWizard.UiText.CustomListSeparator()) + 1)
                                 End If
 
-                                Dim clItem As ListViewItem = resultListView.Items.Add(spListMemberBrowserObject.MemberId().ToString(), spObjectName, 3)
+                                Dim clItem As ListViewItem = DirectCast(resultListView.Invoke(New Func(Of ListViewItem)(Function() resultListView.Items.Add(spListMemberBrowserObject.MemberId().ToString(), spObjectName, 3))), ListViewItem)
 
-                                ' The item was already added to the list at 110; only the group
-                                ' assignment goes through Invoke onto the list's thread. Group
-                                ' indices are fixed: 0 custom lists, 1 document libraries, 2
-                                ' everything else.
+                                ' The item and its group assignment both go through Invoke onto
+                                ' the list's thread. Group indices are fixed: 0 custom lists, 1
+                                ' document libraries, 2 everything else.
                                 resultListView.Invoke(New AddListItemDelegate(AddressOf resultListView.Groups(0).Items.Add), clItem)
 
                             ElseIf spListMemberBrowserObject.GetMemberType() = SharePointClientHost.ListMemberBrowserObject.MemberType.DocumentLibrary Then
 
-                                Dim clItem As ListViewItem = resultListView.Items.Add(spListMemberBrowserObject.MemberId().ToString(), spListMemberBrowserObject.DisplayText(), 3)
+                                Dim clItem As ListViewItem = DirectCast(resultListView.Invoke(New Func(Of ListViewItem)(Function() resultListView.Items.Add(spListMemberBrowserObject.MemberId().ToString(), spListMemberBrowserObject.DisplayText(), 3))), ListViewItem)
 
                                 resultListView.Invoke(New AddListItemDelegate(AddressOf resultListView.Groups(1).Items.Add), clItem)
 
                             Else
 
-                                Dim clItem As ListViewItem = resultListView.Items.Add(spListMemberBrowserObject.MemberId().ToString(), spListMemberBrowserObject.DisplayText(), 3)
+                                Dim clItem As ListViewItem = DirectCast(resultListView.Invoke(New Func(Of ListViewItem)(Function() resultListView.Items.Add(spListMemberBrowserObject.MemberId().ToString(), spListMemberBrowserObject.DisplayText(), 3))), ListViewItem)
 
                                 resultListView.Invoke(New AddListItemDelegate(AddressOf resultListView.Groups(2).Items.Add), clItem)
 
@@ -141,15 +140,15 @@ Namespace ActivityExport
                             ' as both key and text, so two sheets with the same name share a key.
                             Dim spSheetInfo As SharePointClientHost.XLListMemberBrowserObject = DirectCast(result, SharePointClientHost.XLListMemberBrowserObject)
 
-                            Dim clItem As ListViewItem = resultListView.Items.Add(spSheetInfo.DisplayText(), spSheetInfo.DisplayText(), 0)
+                            Dim clItem As ListViewItem = DirectCast(resultListView.Invoke(New Func(Of ListViewItem)(Function() resultListView.Items.Add(spSheetInfo.DisplayText(), spSheetInfo.DisplayText(), 0))), ListViewItem)
 
                             resultListView.Invoke(New AddListItemDelegate(AddressOf resultListView.Groups(0).Items.Add), clItem)
 
                         End If
 
-                        ' iTotalObj stays 1, so the reported percent is processedCount times 100:
-                        ' 0 on the first object, 100 on the second.
-                        owner.processStatusUpdater.OnProcessStatusUpdate(TaskWizard.UiText.ProcessingListsStatus(), CInt((processedCount / iTotalObj) * 100))
+                        ' iTotalObj stays 1, so the reported percent is processedCount times 100,
+                        ' held at 100: 0 on the first object, 100 from the second on.
+                        owner.processStatusUpdater.OnProcessStatusUpdate(TaskWizard.UiText.ProcessingListsStatus(), CInt(Math.Min(100, (processedCount / iTotalObj) * 100)))
 
                     Catch ex As System.Exception
 
