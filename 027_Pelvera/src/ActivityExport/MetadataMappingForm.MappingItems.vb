@@ -17,14 +17,14 @@ Partial Public Class MetadataMappingForm
     ''' <summary>
     ''' In edit mode this rewrites sub items 1 to 3 of the selected row; in add mode it creates a
     ''' row in the third group. Both modes set the sub item 3 tag from the new value. Exceptions are
-    ''' caught here without logging.
+    ''' logged and shown to the user.
     ''' </summary>
     Private Sub UpdateMappingItem(ByVal ItemName As String, ByVal PropertyCaption As String, ByVal PropertyType As String, ByVal PropertyValue As String, ByVal IsEdit As Boolean)
         Try
             Dim PropertyItem As ListViewItem
             If IsEdit Then
                 ' Edit mode rewrites the first selected row in place. With nothing selected this
-                ' throws, and the Catch below ends the call with no change.
+                ' throws, and the Catch below logs and shows the error.
                 PropertyItem = ItemsToMapListView.SelectedItems.Item(0)
                 PropertyItem.SubItems(1).Text = PropertyCaption
                 PropertyItem.SubItems(2).Text = PropertyType
@@ -62,6 +62,8 @@ Partial Public Class MetadataMappingForm
                 PropertyItem.Selected = True
             End If
         Catch ex As Exception
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.gev(), "UpdateMappingItem", ex.Message)
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
