@@ -110,7 +110,8 @@ Partial Public Class CredentialForm
     End Sub
     ''' <summary>
     ''' In edit mode the selected row's columns 1–3 are overwritten. Otherwise a new custom row is
-    ''' appended and selected. Any exception, such as edit mode with no selection, is swallowed.
+    ''' appended and selected. Any exception, such as edit mode with no selection, is logged and
+    ''' shown to the user.
     ''' </summary>
     Private Sub SetItemValues(ByVal folderName As String, ByVal folderNameAlt As String, ByVal fileName As String, ByVal fileNameAlt As String, ByVal bIsEditMode As Boolean)
         Try
@@ -131,7 +132,8 @@ Partial Public Class CredentialForm
                 lstItem.Selected = True
             End If
         Catch ex As Exception
-            'do nothing
+            LogManager.GetInstance().WriteToLog(Strings2.MapUI, "SetItemValues", ex.Message)
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
     Private Sub EditSelectedItem()
