@@ -429,6 +429,7 @@ Public Class NewColumnDialog
             If (isExists) Then
                 m_source = _mappingController.Source
                 m_default = _mappingController.AlternateValue
+                m_type = _mappingController.SourceType
                 ' Setting SelectedIndex runs CbosourceType_SelectedIndexChanged, which reads
                 ' m_source and then empties it in its Finally block. m_source must therefore be
                 ' assigned before this line.
