@@ -29,14 +29,13 @@ Friend Class EmlReader
     ''' </summary>
     Public Sub New(ByVal Filename As String)
         Try
-            Dim filestream As New FileStream(Filename, FileMode.Open, FileAccess.Read)
+            Dim filestream As New FileStream(Filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             Dim byteArray(filestream.Length - 1) As Byte
             filestream.Read(byteArray, 0, filestream.Length)
             filestream.Dispose()
             Dim str As String
-            ' ASCII decoding turns every byte above 127 into '?', so non-ASCII header text is not
-            ' preserved.
-            str = System.Text.Encoding.ASCII.GetChars(byteArray)
+            ' The bytes are decoded as UTF-8, so non-ASCII header text is preserved.
+            str = System.Text.Encoding.UTF8.GetChars(byteArray)
             ExtractMailProperties(New StringReader(str))
             GetProperties()
         Catch ex As Exception
@@ -524,10 +523,10 @@ Friend Class EmlReader
         Dim headerArray() As String
         Try
             If message.CC.Count = 0 AndAlso Not String.IsNullOrEmpty(message.Headers(StringTable.LookupText670())) Then
-                ' Splitting on commas breaks a quoted display name that contains a comma; such
-                ' pieces fail IsValidEmail and are dropped without a log entry. Duplicate
-                ' addresses are kept.
-                headerArray = message.Headers(StringTable.LookupText670()).Split(New Char() {","c})
+                ' Splitting on commas outside quotes keeps a quoted display name whole; pieces
+                ' that fail IsValidEmail are dropped without a log entry. Duplicate addresses
+                ' are kept.
+                headerArray = Regex.Split(message.Headers(StringTable.LookupText670()), ",(?=(?:[^""]*""[^""]*"")*[^""]*$)")
                 For i As Integer = 0 To headerArray.Length - 1
                     If IsValidEmail(headerArray(i)) Then
                         Dim msg As New System.Net.Mail.MailAddress(headerArray(i))
@@ -540,7 +539,7 @@ Friend Class EmlReader
         End Try
         Try
             If message.To.Count = 0 AndAlso Not String.IsNullOrEmpty(message.Headers(StringTable.LookupText673())) Then
-                headerArray = message.Headers(StringTable.LookupText673()).Split(New Char() {","c})
+                headerArray = Regex.Split(message.Headers(StringTable.LookupText673()), ",(?=(?:[^""]*""[^""]*"")*[^""]*$)")
                 For i As Integer = 0 To headerArray.Length - 1
                     If IsValidEmail(headerArray(i)) Then
                         Dim msg As New System.Net.Mail.MailAddress(headerArray(i))
@@ -616,7 +615,7 @@ Friend Class EmlReader
                         ' the last one.
                         If Not String.IsNullOrEmpty(header.Substring(header.IndexOf(":"c) + 1).TrimStart(" "c)) Then
                             If header.Substring(header.IndexOf(":"c) + 1).TrimStart(" "c).Contains(StringTable.LookupText776()) Then
-                                message.Headers.Set(currentHeader, header.Substring(header.IndexOf(":"c) + 1).TrimStart(" "c).Replace(StringTable.LookupText776(), ""))
+                                message.Headers.Set(currentHeader, header.Substring(header.IndexOf(":"c) + 1).TrimStart(" "c))
                             Else
                                 message.Headers.Set(currentHeader, header.Substring(header.IndexOf(":"c) + 1).TrimStart(" "c))
                             End If
@@ -666,6 +665,7 @@ Friend Class EmlReader
                         Dim attachment As New System.Net.Mail.Attachment(New IO.MemoryStream, contentType)
                         message.Attachments.Add(attachment)
                         contentType.Name = Nothing
+                        message.Headers.Set(StringTable.LookupText666(), New System.Net.Mime.ContentType().ToString())
                         ReadMimePart(sr)
                     End If
 
@@ -678,6 +678,7 @@ Friend Class EmlReader
                         Dim attachment As New System.Net.Mail.Attachment(New IO.MemoryStream, contentType)
                         message.Attachments.Add(attachment)
                         contentType.Name = Nothing
+                        message.Headers.Set(StringTable.LookupText666(), New System.Net.Mime.ContentType().ToString())
                         ReadMimePart(sr)
                     End If
 
