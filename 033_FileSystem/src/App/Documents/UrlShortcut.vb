@@ -18,17 +18,16 @@ Namespace App.Documents
 
             Try
 
-                Dim objFileStream As System.IO.FileStream
                 Dim aby() As Byte
 
-                objFileStream = New System.IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
+                Using objFileStream As New System.IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
 
-                ' ReDim gives Length + 1 elements, so the buffer ends with one zero byte that
-                ' decodes to a NUL character.
-                ReDim aby(CInt(objFileStream.Length))
-                objFileStream.Read(aby, 0, CInt(objFileStream.Length))
+                    ' ReDim gives Length + 1 elements, so the buffer ends with one zero byte that
+                    ' decodes to a NUL character.
+                    ReDim aby(CInt(objFileStream.Length))
+                    objFileStream.Read(aby, 0, CInt(objFileStream.Length))
 
-                objFileStream.Dispose()
+                End Using
 
                 ' ASCII decoding turns every byte above 127 into "?".
                 Parse(New IO.StringReader(New String(System.Text.Encoding.ASCII.GetChars(aby))))
