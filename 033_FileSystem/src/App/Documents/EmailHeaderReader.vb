@@ -10,15 +10,14 @@ Namespace App.Documents
         Public Sub New(ByVal Filename As String)
             Try
 
-                Dim objFileStream As System.IO.FileStream
                 Dim aby() As Byte
 
-                objFileStream = New System.IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
+                Using objFileStream As New System.IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
 
-                ReDim aby(CInt(objFileStream.Length) - 1)
-                objFileStream.Read(aby, 0, CInt(objFileStream.Length))
+                    ReDim aby(CInt(objFileStream.Length) - 1)
+                    objFileStream.Read(aby, 0, CInt(objFileStream.Length))
 
-                objFileStream.Dispose()
+                End Using
 
                 Parse(New IO.StringReader(New String(System.Text.Encoding.ASCII.GetChars(aby))))
 
