@@ -698,9 +698,7 @@ End Class
                 _PropertyCollection.Add(StringTable.LookupText042(), _applicationName)
                 _PropertyCollection.Add(StringTable.LookupText043(), _characterCount)
                 _PropertyCollection.Add(StringTable.LookupText044(), _dateCreated)
-                ' This entry holds fixed text from the string table, not a value read from the
-                ' file.
-                _PropertyCollection.Add(StringTable.LookupText045(), StringTable.LookupText046())
+                _PropertyCollection.Add(StringTable.LookupText045(), _keywords)
                 _PropertyCollection.Add(StringTable.LookupText047(), _lastSavedBy)
                 _PropertyCollection.Add(StringTable.LookupText048(), _dateLastPrinted)
                 _PropertyCollection.Add(StringTable.LookupText049(), _dateLastSaved)
