@@ -383,6 +383,15 @@ Public Class FSMetaXTests
     End Sub
 
     <Fact>
+    Public Sub MailSubjectWithAnAccentedLetterIsRead()
+        Dim eml As String = Path.Combine(_folder, "accented.eml")
+        File.WriteAllText(eml, DocStrings.LookupText678() & ": Café " & DocStrings.LookupText620() & vbCrLf & vbCrLf & "Body" & vbCrLf)
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Contains("Café", CStr(reader.GetSpecialPropertiesInfo(eml)(DocStrings.LookupText339())))
+        reader.close()
+    End Sub
+
+    <Fact>
     Public Sub Mp3TagTitleWithAnAccentedLetterIsRead()
         Dim mp3 As String = Path.Combine(_folder, "song.mp3")
         Dim tag As String = "TAG" & "Café".PadRight(30, ChrW(0)) & "Ann".PadRight(30, ChrW(0)) & New String(ChrW(0), 30) &
