@@ -336,7 +336,7 @@ Namespace Pelvera.SharePoint.Remoting
             ' replaced by them.
             InitializeMembers()
             Me.m_Url = weburl
-            Me.m_WebUrl = webInternalName
+            Me.m_WebUrl = weburl
             ' The request manager and version are shared with the given web, so web must not be
             ' Nothing. That shared manager is not disposed by Dispose.
             Me.m_RequestManager = web.RequestManager
