@@ -35,9 +35,10 @@ Namespace Pelvera.SharePoint.Remoting
         ''' <param name="description">Description of the Group.</param>
         ''' <remarks></remarks>
         Public Sub Add(ByVal name As String, ByVal owner As SPMember, ByVal defaultUser As SPUser, ByVal description As String)
-            ' owner and defaultUser must be non-null, since members are read from both. Only the
-            ' remote call is made, and the new group is not added to this collection's local list.
-            _soapRequestManager.WebAddGroup(_web.Url, New Pelvera.SharePoint.Remoting.Schema.XGroupAdd(name, description, owner.ID, defaultUser.IsDomainGroup))
+            ' owner must be non-null, since its members are read; it counts as a user unless it is
+            ' an SPGroup. Only the remote call is made, and the new group is not added to this
+            ' collection's local list.
+            _soapRequestManager.WebAddGroup(_web.Url, New Pelvera.SharePoint.Remoting.Schema.XGroupAdd(name, description, owner.ID, Not TypeOf owner Is SPGroup))
         End Sub
 
     End Class
