@@ -169,4 +169,14 @@ Public Class CsomJobTests
         Assert.Equal(source.Type, schema.Type)
     End Sub
 
+    <Fact>
+    Public Sub SubSite_ReadThroughWebs_TakesItsInternalNameFromItsUrl()
+        StandIn.SiteStore.EnsureWeb(_site.SiteUrl & "/projects", "Projects", CsomSite.Domain & "\" & CsomSite.Login)
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+
+        Dim child As SPWeb = web.Webs.Cast(Of SPWeb)().Single(Function(w) w.Url.EndsWith("/projects"))
+
+        Assert.Equal("projects", child.InternalName)
+    End Sub
+
 End Class
