@@ -179,4 +179,15 @@ Public Class CsomJobTests
         Assert.Equal("projects", child.InternalName)
     End Sub
 
+    <Fact>
+    Public Sub FilteredLists_ReadWithAnotherRule_AreTheListsOfThatRule()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+
+        Dim tasks As SPListCollection = web("//sp:List[@Title='" & CsomSite.ListTitle & "']")
+        Dim library As SPListCollection = web("//sp:List[@Title='" & CsomSite.LibraryTitle & "']")
+
+        Assert.Equal({CsomSite.ListTitle}, tasks.Cast(Of SPList)().Select(Function(l) l.Title))
+        Assert.Equal({CsomSite.LibraryTitle}, library.Cast(Of SPList)().Select(Function(l) l.Title))
+    End Sub
+
 End Class
