@@ -92,17 +92,19 @@ Partial Public Class SPWeb
 
     Public ReadOnly Property Webs() As SPWebCollection
         Get
+            Dim collected As SPWebCollection = _childsites
             Try
-                ' The collection is assigned before the request. If the request throws, the same
-                ' collection is returned from then on and no new request is sent.
-                If _childsites Is Nothing Then
-                    _childsites = New SPWebCollection(Me)
-                    _requestManager.SendRequest(RequestType.CollectSubWeb, _childsites, False, "")
+                ' The collection is kept only once its request has ended. If the request throws, the
+                ' collection is returned but not kept, so the next read sends a new request.
+                If collected Is Nothing Then
+                    collected = New SPWebCollection(Me)
+                    _requestManager.SendRequest(RequestType.CollectSubWeb, collected, False, "")
+                    _childsites = collected
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "Webs", ex.Message)
             End Try
-            Return _childsites
+            Return collected
         End Get
     End Property
 
