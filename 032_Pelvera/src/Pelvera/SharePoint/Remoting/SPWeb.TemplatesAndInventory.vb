@@ -234,6 +234,10 @@ Namespace Pelvera.SharePoint.Remoting
                     Next
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetListTemplates", ex.Message)
+                Finally
+                    If objWebs IsNot Nothing Then
+                        objWebs.Dispose()
+                    End If
                 End Try
             End If
 
