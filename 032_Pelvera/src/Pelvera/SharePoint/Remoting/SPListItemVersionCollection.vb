@@ -279,9 +279,8 @@ Public Class SPListItemVersionCollection
                     ' date exactly against SPListItemVersion.Created.
                     dtImportTime = SPUtility.GetDateObject(IVNode.Attributes("Modified").Value)
 
-                    ' If the node lacks this attribute, an exception is thrown here and caught
-                    ' below. The entry is still added in Finally.
-                    strFieldValue = CType(IIf((IVNode.Attributes(strNodeName).Value) IsNot System.DBNull.Value, IVNode.Attributes(strNodeName).Value, ""), String)
+                    ' A node that lacks this attribute (an empty value) gives an empty value.
+                    strFieldValue = IVNode.GetAttribute(strNodeName)
                     fieldValue = strFieldValue
                     Select Case field.Type
                         ' Note values are kept as returned.
