@@ -359,8 +359,8 @@ Namespace Pelvera.SharePoint.Remoting
                     Try
 
                         Modified = SPUtility.GetDateObject(versionResult.Attributes("Modified").Value)
-                        ' A missing attribute makes Value fail and sends this node to the Catch.
-                        strPreviousValue = CStr(IIf(versionResult.Attributes(rpcFieldName).Value IsNot DBNull.Value, versionResult.Attributes(rpcFieldName).Value, ""))
+                        ' A missing attribute (an empty value) gives an empty value.
+                        strPreviousValue = versionResult.GetAttribute(rpcFieldName)
                         strValue = strPreviousValue
                         Select Case metadatarankField.Type
                             Case "Note"
