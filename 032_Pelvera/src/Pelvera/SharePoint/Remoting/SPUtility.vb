@@ -1177,9 +1177,6 @@ Public Class SPUtility
         If (rights And PortalRight.CreatePersonalSite) = PortalRight.CreatePersonalSite Then
             str &= "CreatePersonlaSite,"
         End If
-        If (rights And PortalRight.CreateSSCSite) = PortalRight.CreateSSCSite Then
-            str &= "Create Site,"
-        End If
         If (rights And PortalRight.ManageAudiences) = PortalRight.ManageAudiences Then
             str &= "ManageAudiences,"
         End If
