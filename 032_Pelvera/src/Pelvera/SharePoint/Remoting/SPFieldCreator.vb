@@ -655,7 +655,7 @@ Public Class SPFieldCreator
                         ' form "Type:Field". The primary column, whose DisplayName equals the part
                         ' before the colon, must already be queued in FieldCollectionSchema. So
                         ' the primary column has to be added before its secondary columns.
-                        Dim matchingSchemas As IEnumerable(Of XElement) = Me.FieldCollectionSchema.Elements.Where(Function(fieldschema As XElement) String.Equals(fieldschema.Element("Field").@DisplayName, externalContentTypeName, StringComparison.InvariantCultureIgnoreCase)).[Select](Function(fieldschema As XElement)
+                        Dim matchingSchemas As IEnumerable(Of XElement) = Me.FieldCollectionSchema.Elements.Where(Function(fieldschema As XElement) fieldschema.Element("Field") IsNot Nothing AndAlso String.Equals(fieldschema.Element("Field").@DisplayName, externalContentTypeName, StringComparison.InvariantCultureIgnoreCase)).[Select](Function(fieldschema As XElement)
                                                                                                                                                                                                                                                                                   Return fieldschema
                                                                                                                                                                                                                                                                               End Function)
                         If (matchingSchemas.Count > 0) Then
@@ -1047,7 +1047,7 @@ Public Class SPFieldCreator
                         Dim splitDispName() As String = displayName.Split(":"c)
                         externalContentTypeName = splitDispName(0)
                         secondaryFieldName = splitDispName(1)
-                        Dim matchingSchemas As IEnumerable(Of XElement) = Me.FieldCollectionSchema.Elements.Where(Function(fieldschema As XElement) String.Equals(fieldschema.Element("Field").@DisplayName, externalContentTypeName, StringComparison.InvariantCultureIgnoreCase)).[Select](Function(fieldschema As XElement)
+                        Dim matchingSchemas As IEnumerable(Of XElement) = Me.FieldCollectionSchema.Elements.Where(Function(fieldschema As XElement) fieldschema.Element("Field") IsNot Nothing AndAlso String.Equals(fieldschema.Element("Field").@DisplayName, externalContentTypeName, StringComparison.InvariantCultureIgnoreCase)).[Select](Function(fieldschema As XElement)
                                                                                                                                                                                                                                                                                   Return fieldschema
                                                                                                                                                                                                                                                                               End Function)
                         If (matchingSchemas.Count > 0) Then
