@@ -475,10 +475,11 @@ Namespace Pelvera.SharePoint.Remoting
                 viewD.Query = sourceView.Query.Query
                 viewD.Aggregations = sourceView.AggregationData
             Catch ex As Exception
-                ' If anything fails while the descriptor is built, the error is logged and no
-                ' change is sent to the server.
+                ' If anything fails while the descriptor is built, the error is logged, no
+                ' change is sent to the server and the error reaches the caller.
                 value = False
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPView", "Update", ex.Message)
+                Throw
             Finally
                 ' The server call sits in Finally so that it runs only after the descriptor is
                 ' complete. Exceptions raised by the call itself are not caught here and reach the
