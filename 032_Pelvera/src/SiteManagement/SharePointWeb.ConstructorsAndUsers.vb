@@ -175,6 +175,7 @@ Namespace SiteManagement
                 roleAssignments = Session.ModernCollector.GetWebRoleAssignments(Me)
                 Using context As ClientContext = Session.GetClientContext(SiteUrl)
                     For Each assignment In roleAssignments
+                        loginName = String.Empty
                         Try
                             ' Only principals of type User reach the handler; every other
                             ' principal type in the assignments is skipped.
@@ -219,7 +220,7 @@ Namespace SiteManagement
                                 handler.OnCreateUnavailableUser(groupUser)
                             End If
                         Catch ex As Exception
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.ghb(), Resources2.MessageStrings.gnh(), ex.Message, assignment.Member.LoginName)
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.MessageStrings.ghb(), Resources2.MessageStrings.gnh(), ex.Message, loginName)
                         End Try
                     Next
                 End Using
