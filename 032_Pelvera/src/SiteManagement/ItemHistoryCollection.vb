@@ -1035,7 +1035,7 @@ Namespace SiteManagement
                 For Each row As XmlElement In historyElement.ChildNodes
                     Try
                         recordedAt = DateParser.ParseDate(row.Attributes(Resources2.MessageStrings.ebs()).Value, New CultureInfo(mParentItem.ParentList.LocaleId))
-                        itemValue = CStr(IIf(CObj(row.Attributes(fieldName).Value) IsNot DBNull.Value, row.Attributes(fieldName).Value, ""))
+                        itemValue = row.GetAttribute(fieldName)
                         ' Every field except ebq() is read as a date in the list's locale and
                         ' moved by TimeZoneOffset minutes. ebq() takes the item's own ItemDate
                         ' instead of the row value.
@@ -1083,7 +1083,7 @@ Namespace SiteManagement
                 For Each row As XmlElement In historyElement.ChildNodes
                     Try
                         recordedAt = DateParser.ParseDate(row.Attributes(Resources2.MessageStrings.ebs()).Value, New CultureInfo(mParentItem.ParentList.LocaleId))
-                        rawValue = CStr(IIf(CObj(row.Attributes(fieldName).Value) IsNot DBNull.Value, row.Attributes(fieldName).Value, ""))
+                        rawValue = row.GetAttribute(fieldName)
                         itemValue = rawValue
                         Select Case fldField.TypeName
                             ' Continue For leaves the Try through its Finally block, so a fiv()
