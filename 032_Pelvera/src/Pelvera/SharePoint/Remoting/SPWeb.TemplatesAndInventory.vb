@@ -312,6 +312,7 @@ Namespace Pelvera.SharePoint.Remoting
                     ctx.Load(ctx.Web.SiteGroups)
                     ctx.ExecuteQuery()
                     For Each roleassignment As RoleAssignment In RoleAssignemnstDetails
+                        userGroupName = String.Empty
                         Try
                             ' Every principal that is not a user is treated as a group. If the
                             ' loaded member is not a Group instance, the DirectCast below throws,
@@ -331,7 +332,7 @@ Namespace Pelvera.SharePoint.Remoting
                                 Continue For
                             End If
                         Catch ex As Exception
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteGroupsAvailable", ex.Message, roleassignment.Member.LoginName)
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteGroupsAvailable", ex.Message, userGroupName)
                         End Try
                     Next
                     End Using
@@ -385,6 +386,7 @@ Namespace Pelvera.SharePoint.Remoting
                         Dim notes As String
                         Dim email As String
                         For Each roleassignment As RoleAssignment In RoleAssignemnstDetails
+                            loginName = String.Empty
                             Try
 
                                 If roleassignment.Member.PrincipalType = PrincipalType.User Then
@@ -436,7 +438,7 @@ Namespace Pelvera.SharePoint.Remoting
                                     Me.m_siteUsers.AddToCollection(spUser)
                                 End If
                             Catch ex As Exception
-                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteUserPermission", ex.Message, roleassignment.Member.LoginName)
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteUserPermission", ex.Message, loginName)
                             End Try
                         Next
                     End Using
