@@ -312,6 +312,56 @@ Public Class FSMetaXTests
     End Sub
 
     <Fact>
+    Public Sub PhotoWithTheJpegExtensionIsReadAsAnImage()
+        Dim photo As String = Path.Combine(_folder, "photo.jpeg")
+        Using picture As New Bitmap(40, 30)
+            picture.Save(photo, ImageFormat.Jpeg)
+        End Using
+        Dim reader As New App.Documents.FilePropertyReader()
+        Dim special As IDictionary(Of String, Object) = reader.GetSpecialPropertiesInfo(photo)
+        Assert.NotNull(special)
+        Assert.Equal(40, special(DocStrings.LookupText526()))
+        reader.close()
+    End Sub
+
+    <Fact>
+    Public Sub ShortcutWithoutAFinalLineBreakIsRead()
+        Dim shortcut As String = Path.Combine(_folder, "site.url")
+        File.WriteAllText(shortcut, DocStrings.LookupText698() & vbCrLf & "URL=http://example.com/")
+        Dim reader As New App.Documents.FilePropertyReader()
+        Dim special As IDictionary(Of String, Object) = reader.GetSpecialPropertiesInfo(shortcut)
+        Assert.NotNull(special)
+        Assert.True(special.ContainsKey(DocStrings.LookupText312()))
+        reader.close()
+    End Sub
+
+    ''' <summary>
+    ''' A package whose core properties entry (the reader's entry and element names) holds the
+    ''' given elements.
+    ''' </summary>
+    Private Shared Sub WritePackage(ByVal fileName As String, ByVal coreElements As String)
+        Using archive As New IO.Compression.ZipArchive(File.Create(fileName), IO.Compression.ZipArchiveMode.Create)
+            Using writer As New StreamWriter(archive.CreateEntry(DocStrings.LookupText030()).Open())
+                writer.Write("<core>" & coreElements & "</core>")
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SecondDocumentWithoutATitleDoesNotReportTheFirstOnesTitle()
+        Dim first As String = Path.Combine(_folder, "first.docx")
+        WritePackage(first, "<" & DocStrings.LookupText005() & ">Letter</" & DocStrings.LookupText005() & ">")
+        Dim second As String = Path.Combine(_folder, "second.docx")
+        WritePackage(second, "<" & DocStrings.LookupText007() & ">Ann</" & DocStrings.LookupText007() & ">")
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Equal("Letter", reader.GetSummaryProperties(first).Title)
+        Dim summary As Global.FileSystem.IFSSummaryProperties = reader.GetSummaryProperties(second)
+        Assert.Equal("Ann", summary.Author)
+        Assert.True(String.IsNullOrEmpty(summary.Title))
+        reader.close()
+    End Sub
+
+    <Fact>
     Public Sub OfficeAndMailFilesAreReadWithoutFailing()
         Dim docx As String = Path.Combine(_folder, "letter.docx")
         WriteWordDocument(docx)
@@ -329,6 +379,57 @@ Public Class FSMetaXTests
         Assert.NotNull(reader.GetAdvancedSummaryProperties(docx))
         Assert.True(reader.GetSpecialPropertiesInfo(eml).ContainsKey(DocStrings.LookupText339()))
         Assert.True(reader.GetSpecialPropertiesInfo(msg).ContainsKey(DocStrings.LookupText339()))
+        reader.close()
+    End Sub
+
+    <Fact>
+    Public Sub MailSubjectWithAnAccentedLetterIsRead()
+        Dim eml As String = Path.Combine(_folder, "accented.eml")
+        File.WriteAllText(eml, DocStrings.LookupText678() & ": Café " & DocStrings.LookupText620() & vbCrLf & vbCrLf & "Body" & vbCrLf)
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Contains("Café", CStr(reader.GetSpecialPropertiesInfo(eml)(DocStrings.LookupText339())))
+        reader.close()
+    End Sub
+
+    <Fact>
+    Public Sub Mp3TagTitleWithAnAccentedLetterIsRead()
+        Dim mp3 As String = Path.Combine(_folder, "song.mp3")
+        Dim tag As String = "TAG" & "Café".PadRight(30, ChrW(0)) & "Ann".PadRight(30, ChrW(0)) & New String(ChrW(0), 30) &
+            "2020" & New String(ChrW(0), 28) & ChrW(0) & ChrW(1) & ChrW(0)
+        File.WriteAllBytes(mp3, New Byte(199) {}.Concat(System.Text.Encoding.GetEncoding(28591).GetBytes(tag)).ToArray())
+        Dim reader As New App.Documents.FilePropertyReader()
+        Dim summary As FileSystem.IFSSummaryProperties = reader.GetSummaryProperties(mp3)
+        Assert.Equal("Café", summary.Title)
+        Assert.Equal("Ann", summary.Author)
+        reader.close()
+    End Sub
+
+    <Fact>
+    Public Sub Mp3WithoutATagHasNoTitle()
+        Dim mp3 As String = Path.Combine(_folder, "untagged.mp3")
+        File.WriteAllBytes(mp3, Enumerable.Repeat(CByte(&H55), 300).ToArray())
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Equal("", reader.GetSummaryProperties(mp3).Title)
+        reader.close()
+    End Sub
+
+    <Fact>
+    Public Sub WmaTitleWithHangulLettersIsRead()
+        Dim wma As String = Path.Combine(_folder, "song.wma")
+        Dim title As Byte() = System.Text.Encoding.Unicode.GetBytes("한국" & ChrW(0))
+        Using writer As New BinaryWriter(File.Create(wma))
+            writer.Write(New Guid("75B22630-668E-11CF-A6D9-00AA0062CE6C").ToByteArray())
+            writer.Write(CLng(30 + 34 + title.Length))
+            writer.Write(1)
+            writer.Write(New Byte(1) {})
+            writer.Write(New Guid("75B22633-668E-11CF-A6D9-00AA0062CE6C").ToByteArray())
+            writer.Write(CLng(34 + title.Length))
+            writer.Write(CShort(title.Length))
+            writer.Write(New Byte(7) {})
+            writer.Write(title)
+        End Using
+        Dim reader As New App.Documents.FilePropertyReader()
+        Assert.Equal("한국", reader.GetSummaryProperties(wma).Title)
         reader.close()
     End Sub
 

@@ -195,6 +195,114 @@ Public Class MappingSettingsFormTests
         Assert.Equal("Contribute", pair.Destination)
     End Sub
 
+    ' The column store root of the same window: selecting it shows the column store page. (Its boxes are filled through
+    ' the reporter under a hidden key, a placeholder, so only the page is checked.)
+    <Fact>
+    Public Sub ColumnStoreRootShowsTheColumnStorePage()
+        Dim shown As TabPage = Nothing
+        Dim expected As TabPage = Nothing
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             expected = window.ColumnStoreTabPage
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(7)
+                                             shown = window.SettingsTabControl.TabPages.Cast(Of TabPage)().Single()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+
+        Assert.Same(expected, shown)
+    End Sub
+
+    ' The column mapping dialog of the same window, a value for the property destination: the token picked in its list
+    ' is the mapping's source that Save writes into the template.
+    <Fact>
+    Public Sub PropertyDestinationValueSavesThePickedToken()
+        Pelvera.XPlica.MappingSettings.CreateInstance("Contoso columns", False).Save()
+        Dim dialogTimer As New Timer With {.Interval = 200}
+        AddHandler dialogTimer.Tick, Sub()
+                                         Dim dialog As ActivityLogExport.ColumnMappingForm = Application.OpenForms.OfType(Of ActivityLogExport.ColumnMappingForm)().SingleOrDefault()
+                                         If dialog Is Nothing Then Return
+                                         dialogTimer.Stop()
+                                         Try
+                                             dialog.CboDestination.Text = ExportWizard.Strings2.GetPropertyText()
+                                             dialog.CboSourceType.SelectedIndex = dialog.CboSourceType.FindStringExact(ExportWizard.Strings2.GetValueText())
+                                             dialog.CboSource.SelectedIndex = dialog.CboSource.FindStringExact(ExportWizard.Strings2.GetCurrentYearText())
+                                             dialog.SetValueButton.PerformClick()
+                                         Finally
+                                             dialog.Close()
+                                         End Try
+                                     End Sub
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(3).Nodes.Add("Contoso columns", "Contoso columns")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(3).Nodes(0)
+                                             dialogTimer.Start()
+                                             window.MappingAddButton.PerformClick()
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+        dialogTimer.Dispose()
+
+        Dim saved As Pelvera.XPlica.MappingSettings = Pelvera.XPlica.MappingSettings.Retrieve("Contoso columns")
+        Dim column As Pelvera.XPlica.MappingColumns = saved.ColumnMapping.columns.Single()
+        Assert.Equal(ExportWizard.Strings2.GetPropertyText(), column.Destination)
+        Assert.Equal(ExportWizard.Strings2.GetCurrentYearText(), column.Source)
+    End Sub
+
+    ' The list template page of the same window: a typed pair added and saved, then the grid cleared and saved again;
+    ' the template then holds no pair.
+    <Fact>
+    Public Sub ListTemplatePageClearedAndSavedLeavesTheTemplateEmpty()
+        Pelvera.XPlica.ListTemplateOptionsManager.Create("Contoso lists").Save()
+        Dim pairs As New List(Of Integer)
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "StatusDialog") Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(6).Nodes.Add("Contoso lists", "Contoso lists")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(6).Nodes(0)
+                                             window.ListComboBox.Text = "Announcements"
+                                             window.SiteComboBox.Text = "News"
+                                             window.AddTemplateButton.PerformClick()
+                                             window.EditNodeButton.PerformClick()
+                                             pairs.Add(Pelvera.XPlica.ListTemplateOptionsManager.Retrieve("Contoso lists").Templates.MappedTemplates.Count)
+                                             window.clearListMappingsButton.PerformClick()
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        ' The empty save's notice and the close's save question are answered (No where asked).
+        Dim messageTimer As New Timer With {.Interval = 100}
+        AddHandler messageTimer.Tick, Sub()
+                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                              Dim no As Button = open.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.No OrElse b.Text.Replace("&", "") = "No")
+                                              If no Is Nothing Then open.Close() Else no.PerformClick()
+                                          Next
+                                      End Sub
+        messageTimer.Start()
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+        messageTimer.Dispose()
+
+        Assert.Equal({1}, pairs)
+        Assert.Empty(Pelvera.XPlica.ListTemplateOptionsManager.Retrieve("Contoso lists").Templates.MappedTemplates)
+    End Sub
+
     ' start → publish wizard → mapping templates page → its edit button; the window's own timer works the window.
     Private Shared Sub OpenTheWindowFromTheMappingTemplatesPage(ByVal windowTimer As Timer)
         Dim timer As New Timer With {.Interval = 200}

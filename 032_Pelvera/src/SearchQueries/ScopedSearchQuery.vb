@@ -38,7 +38,7 @@ Namespace SearchQueries
                 Else
                     ' The text is non-blank here and is wrapped between ScopedSearchTextStart and
                     ' ScopedTermEnd.
-                    _queryBuilder.Append(ResourceStrings.ScopedSearchTextStart() & _searchText & ResourceStrings.ScopedTermEnd())
+                    _queryBuilder.Append(ResourceStrings.ScopedSearchTextStart() & System.Security.SecurityElement.Escape(_searchText) & ResourceStrings.ScopedTermEnd())
                 End If
 
                 'Adds the result type for search
@@ -113,7 +113,7 @@ Namespace SearchQueries
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ExcelDocuments
                     resultTypeQueryString = ResourceStrings.ScopedExcelDocumentsType()
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.FormLibrary
-                    resultTypeQueryString = ResourceStrings.ScopedDocumentLibraryType()
+                    resultTypeQueryString = ResourceStrings.ScopedFormLibraryType()
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Issues
                     resultTypeQueryString = ResourceStrings.ScopedIssuesType()
                 Case Pelvera.SharePoint.Remoting.Search.SearchResultType.KPIList

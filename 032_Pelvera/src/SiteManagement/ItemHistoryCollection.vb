@@ -606,7 +606,7 @@ Namespace SiteManagement
                             Case Resources2.MessageStrings.fiv(), Resources2.MessageStrings.fgh()
                                 isTarget = True
                             Case Resources2.MessageStrings.eha(), Resources2.MessageStrings.egz()
-                                isSecondary = False
+                                isSecondary = True
                         End Select
 
                         internalName = _Text.RpcText.GetRpcInternalName(fld.Name)
@@ -903,6 +903,7 @@ Namespace SiteManagement
                         Case Resources2.MessageStrings.fiv(), Resources2.MessageStrings.fgh()
                             itemValue = fieldValue.Replace(Resources2.MessageStrings.fja(), Resources2.MessageStrings.fir())
                             itemValue = itemValue.Replace(Resources2.MessageStrings.fiz(), Resources2.MessageStrings.fir())
+                            values.Item(internalName) = itemValue
                         Case Resources2.MessageStrings.gve()
                             Select Case fld.LookupList
                                 Case Resources2.MessageStrings.eta()
@@ -1009,7 +1010,7 @@ Namespace SiteManagement
                     accountName = mParentItem.ParentList.Context.LookupAccountName(CStr(number))
                     If accountName IsNot Nothing AndAlso accountName <> String.Empty Then
                         result = result + accountName + Resources2.MessageStrings.env()
-                    Else
+                    ElseIf index + 1 < tokens.Length Then
                         accountName = tokens(index + 1)
                         result = result + accountName + Resources2.MessageStrings.env()
                     End If
@@ -1034,7 +1035,7 @@ Namespace SiteManagement
                 For Each row As XmlElement In historyElement.ChildNodes
                     Try
                         recordedAt = DateParser.ParseDate(row.Attributes(Resources2.MessageStrings.ebs()).Value, New CultureInfo(mParentItem.ParentList.LocaleId))
-                        itemValue = CStr(IIf(CObj(row.Attributes(fieldName).Value) IsNot DBNull.Value, row.Attributes(fieldName).Value, ""))
+                        itemValue = row.GetAttribute(fieldName)
                         ' Every field except ebq() is read as a date in the list's locale and
                         ' moved by TimeZoneOffset minutes. ebq() takes the item's own ItemDate
                         ' instead of the row value.
@@ -1082,7 +1083,7 @@ Namespace SiteManagement
                 For Each row As XmlElement In historyElement.ChildNodes
                     Try
                         recordedAt = DateParser.ParseDate(row.Attributes(Resources2.MessageStrings.ebs()).Value, New CultureInfo(mParentItem.ParentList.LocaleId))
-                        rawValue = CStr(IIf(CObj(row.Attributes(fieldName).Value) IsNot DBNull.Value, row.Attributes(fieldName).Value, ""))
+                        rawValue = row.GetAttribute(fieldName)
                         itemValue = rawValue
                         Select Case fldField.TypeName
                             ' Continue For leaves the Try through its Finally block, so a fiv()

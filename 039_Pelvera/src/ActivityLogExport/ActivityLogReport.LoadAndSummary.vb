@@ -144,7 +144,8 @@ Namespace ActivityLogExport
                 If (documentStream IsNot Nothing) Then
                     afterOpenWebBrowser.DocumentStream = documentStream
 
-                    afterOpenWebBrowser.Refresh()
+                    ' The browser reads the stream after this method returns, so it keeps the stream.
+                    documentStream = Nothing
                 Else
                     afterOpenWebBrowser.DocumentText = Strings2.DocumentMissingText
                 End If
@@ -154,8 +155,8 @@ Namespace ActivityLogExport
                 afterOpenWebBrowser.DocumentText = Strings2.DocumentErrorPrefix & ex.Message & Strings2.DocumentErrorSuffix
                 Logging.LogManager.GetLogger().WriteToLog(Strings2.LogSource, Strings2.DocumentLogContext, ex)
             Finally
-                ' The stream is closed on every path, whether the document loaded, the resource
-                ' was missing, or an exception was raised.
+                ' The stream is closed here unless it was handed to the browser, which reads it
+                ' after this method returns.
                 If (documentStream IsNot Nothing) Then
                     documentStream.Close()
                     documentStream.Dispose()
@@ -431,8 +432,8 @@ Namespace ActivityLogExport
 
                         ' Libraries without statistics are counted as the settings total minus the
                         ' exported ones. With 5 libraries and 3 exported this gives 2. With 3
-                        ' libraries and all 3 exported it gives 0, and the check below then shows
-                        ' 3 instead.
+                        ' libraries and all 3 exported it gives 0, and the check below then gives
+                        ' 3 instead. The libraries row of the source section shows the settings total.
                         overallLibraryCount = totalProcessingItems - exportedLibraryCount
                         'Added code to handle if overall library count shows 0 and exported library count shows greater than 0 value.
 
@@ -442,7 +443,7 @@ Namespace ActivityLogExport
 
                         processLogBase.AddRow(New Object() {Strings2.SummaryHeading})
                         processLogBase.AddRow(New Object() {Strings2.SourceHeading})
-                        processLogBase.AddRow(New Object() {Strings2.LibraryCountLabel, overallLibraryCount.ToString(Strings2.CountFormat)}, False, False, False)
+                        processLogBase.AddRow(New Object() {Strings2.LibraryCountLabel, totalProcessingItems.ToString(Strings2.CountFormat)}, False, False, False)
                         processLogBase.AddRow(New Object() {Strings2.TotalFoldersLabel, totalExportedFolders.ToString(Strings2.CountFormat)}, False, False, False)
                         processLogBase.AddRow(New Object() {Strings2.TotalFilesLabel, totalExportedFiles.ToString(Strings2.CountFormat)}, False, False, False)
                         processLogBase.AddRow(New Object() {Strings2.TotalFileVersionsLabel, totalExportedFileVersions.ToString(Strings2.CountFormat)}, False, False, False)

@@ -189,9 +189,10 @@ Partial Public Class ActivityLogReport2
                         If reader(Strings2.GetDateColumnName()) IsNot DBNull.Value Then Double.TryParse(reader(Strings2.GetDateColumnName()), dateValue)
                         If reader(Strings2.GetTimeColumnName()) IsNot DBNull.Value Then Double.TryParse(reader(Strings2.GetTimeColumnName()), timeValue)
                         If reader(Strings2.GetDurationColumnName()) IsNot DBNull.Value Then Double.TryParse(reader(Strings2.GetDurationColumnName()), durationValue)
-                        ' statusCode is not reset per row. A null status keeps the previous row's
-                        ' value, and an unparsable one sets it to 0, because TryParse writes 0
+                        ' statusCode is reset per row. A null status leaves it 0, and an
+                        ' unparsable one also sets it to 0, because TryParse writes 0
                         ' when it fails.
+                        statusCode = 0
                         If reader(Strings2.GetStatusCodeColumnName()) IsNot DBNull.Value Then Int32.TryParse(reader(Strings2.GetStatusCodeColumnName()), statusCode)
                         ' Only the last flag depends on the row, and it is True only for status
                         ' -5.
@@ -220,11 +221,12 @@ Partial Public Class ActivityLogReport2
             End If
             ' Reported as complete after cancellation or a page error as well.
             ProgressReporter.UpdateProgress(writer.ProcessText, 100)
-            writer.OnEnd()
         Catch exportError As Exception
             ' Errors from the writer are logged only; no message box is shown here.
             Logging.LogManager.GetLogger().WriteToLog(Strings2.GetActivityReportErrorPrefixInLogFile(), Strings2.GetLogErrorType(), Strings2.GetExportActivitiesToExcelErrorInLogFile(), Strings2.GetGenerateReportMethodName(), exportError.Message)
         Finally
+            ' OnEnd sits in Finally, so it runs even when an exception reached the Catch above.
+            writer.OnEnd()
             AppHost.GridHelper.FlushMemory(IntPtr.Zero)
             ' The reader is closed before the connection it reads from.
             If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()

@@ -239,7 +239,7 @@ Public Class SPUtility
                 userName = associatedWeb.QueryUserName(CStr(userId))
                 If userName IsNot Nothing AndAlso userName <> String.Empty Then
                     result = result & userName & ";"
-                Else
+                ElseIf index + 1 < parts.Length Then
                     userName = parts(index + 1)
                     result = result & userName & ";"
                 End If
@@ -415,7 +415,7 @@ Public Class SPUtility
         Try
             If nodes(0).ChildNodes IsNot Nothing Then
                 For Each childNode As XmlNode In nodes(0).ChildNodes
-                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
+                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name") IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
                         childNode.InnerText = Value
                         Exit For
                     End If
@@ -435,7 +435,7 @@ Public Class SPUtility
         Try
             If nodes(0).ChildNodes IsNot Nothing Then
                 For Each childNode As XmlNode In nodes(0).ChildNodes
-                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
+                    If childNode.Attributes IsNot Nothing AndAlso childNode.Attributes("name") IsNot Nothing AndAlso childNode.Attributes("name").Value.Equals(AttributeName) AndAlso Not childNode.InnerText.Equals(String.Empty) Then
                         result = childNode.InnerText
                         Exit For
                     End If
@@ -1176,9 +1176,6 @@ Public Class SPUtility
         End If
         If (rights And PortalRight.CreatePersonalSite) = PortalRight.CreatePersonalSite Then
             str &= "CreatePersonlaSite,"
-        End If
-        If (rights And PortalRight.CreateSSCSite) = PortalRight.CreateSSCSite Then
-            str &= "Create Site,"
         End If
         If (rights And PortalRight.ManageAudiences) = PortalRight.ManageAudiences Then
             str &= "ManageAudiences,"

@@ -206,10 +206,15 @@ Namespace Pelvera.SharePoint.Remoting
                     ' If the service returns Nothing, ChildNodes throws and the Catch returns an
                     ' empty list.
                     For Each listTemplate As XmlNode In listTemplates.ChildNodes
-                        ' Missing attributes keep the value read from the previous node, because
-                        ' these variables live outside the loop. A missing or non-numeric Type on
+                        ' A missing Type keeps the value read from the previous node, because
+                        ' templatetype lives outside the loop; other attributes start empty for
+                        ' each node. A missing or non-numeric Type on
                         ' the first node makes CInt throw, and the outer Catch then ends the whole
                         ' loop, returning only the templates gathered so far.
+                        displayName = String.Empty
+                        internalName = String.Empty
+                        strLibType = String.Empty
+                        strFeatureId = String.Empty
                         If Not (listTemplate.Attributes("Type") Is Nothing) Then
                             templatetype = listTemplate.Attributes("Type").Value
                         End If
@@ -229,6 +234,10 @@ Namespace Pelvera.SharePoint.Remoting
                     Next
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetListTemplates", ex.Message)
+                Finally
+                    If objWebs IsNot Nothing Then
+                        objWebs.Dispose()
+                    End If
                 End Try
             End If
 
@@ -299,10 +308,11 @@ Namespace Pelvera.SharePoint.Remoting
                     Dim RoleAssignemnstDetails As List(Of RoleAssignment) = Me.RoleAssignmentsCSOM
                     Dim userGroupName As String
                     Dim ug As SPUserGroup = Nothing
-                    Dim ctx As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
+                    Using ctx As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
                     ctx.Load(ctx.Web.SiteGroups)
                     ctx.ExecuteQuery()
                     For Each roleassignment As RoleAssignment In RoleAssignemnstDetails
+                        userGroupName = String.Empty
                         Try
                             ' Every principal that is not a user is treated as a group. If the
                             ' loaded member is not a Group instance, the DirectCast below throws,
@@ -322,9 +332,10 @@ Namespace Pelvera.SharePoint.Remoting
                                 Continue For
                             End If
                         Catch ex As Exception
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteGroupsAvailable", ex.Message, roleassignment.Member.LoginName)
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteGroupsAvailable", ex.Message, userGroupName)
                         End Try
                     Next
+                    End Using
                 End If
             Else
                 Dim objUserGroupWS As Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup = Nothing
@@ -366,18 +377,23 @@ Namespace Pelvera.SharePoint.Remoting
                 If Not (Me.RoleAssignmentsCSOM Is Nothing) Then
                     Dim RoleAssignemnstDetails As List(Of RoleAssignment) = Me.RoleAssignmentsCSOM
                     Using ctx As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
-                        ' These are declared once outside the loop and never cleared. A user whose
-                        ' item has no Name, Notes, EMail or IsSiteAdmin value therefore keeps the
-                        ' previous user's value for that field.
+                        ' These are declared once outside the loop and cleared for each user, so a
+                        ' user whose item has no Name, Notes, EMail or IsSiteAdmin value gets an
+                        ' empty value for that field.
                         Dim name As String
                         Dim loginName As String
                         Dim siteAdmin As Boolean
                         Dim notes As String
                         Dim email As String
                         For Each roleassignment As RoleAssignment In RoleAssignemnstDetails
+                            loginName = String.Empty
                             Try
 
                                 If roleassignment.Member.PrincipalType = PrincipalType.User Then
+                                    name = Nothing
+                                    siteAdmin = False
+                                    notes = Nothing
+                                    email = Nothing
                                     ' The user is looked up by principal Id in the site user
                                     ' information list, so Member.Id must already be available on
                                     ' the role assignment.
@@ -422,7 +438,7 @@ Namespace Pelvera.SharePoint.Remoting
                                     Me.m_siteUsers.AddToCollection(spUser)
                                 End If
                             Catch ex As Exception
-                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteUserPermission", ex.Message, roleassignment.Member.LoginName)
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteUserPermission", ex.Message, loginName)
                             End Try
                         Next
                     End Using
