@@ -147,7 +147,7 @@ Partial Public Class MappingSettingsForm
                     MetadataDefaults.MetadataSettings.ImportFolderModifiedBy = False
                     MetadataDefaults.MetadataSettings.FolderModifiedByOptions = Pelvera.XPlica.SystemUserUpdateOptions.Default
             End Select
-            MetadataDefaults.MetadataSettings.AlternateFolderCreatedByType = Integer.Parse(lvItem.SubItems(3).Tag)
+            MetadataDefaults.MetadataSettings.AlternateFolderModifiedByType = Integer.Parse(lvItem.SubItems(3).Tag)
             MetadataDefaults.MetadataSettings.AlternateFolderModifiedBy = alternateValue
         Catch ex As Exception
             LogManager.GetLogger().WriteToLog(Strings2.LogSource(), Strings2.ApplyFolderModifiedByError(), ex.Message)
