@@ -41,6 +41,7 @@ Partial Public Class MappingSettingsForm
             Me.LoadSelectedItem()
 
             columnMapping.ShowDialog(Me)
+            columnMapping.Dispose()
 
         Catch ex As Exception
             LogManager.GetLogger().WriteToLog(Strings2.ColumnMappingLogFileLocation(), Strings2.EditColumnMappingError(), ex.Message)
