@@ -44,17 +44,22 @@ Partial Public Class MappingSettingsForm
                 ' every exit path, including after a logged exception.
                 processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
                 Try
-                    Dim rootEntry As New DirectoryEntry()
+                    Using rootEntry As New DirectoryEntry()
                     rootEntry.Path = Strings2.hzc()
                     ' Only children whose SchemaClassName matches Strings2.Ы() are added, and the
                     ' match is case-sensitive because ignoreCase is False. Progress is reported as
                     ' 100 once for each match.
                     For Each childEntry As DirectoryEntry In rootEntry.Children
+                        Try
                         If String.Compare(childEntry.SchemaClassName, Strings2.Ы(), False) = 0 Then
                             groupNames.Add(childEntry.Name)
                             processStatusUpdater.__na8681e1addc28b345904a4d2(Strings2.hzd(), 100)
                         End If
+                        Finally
+                            childEntry.Dispose()
+                        End Try
                     Next
+                    End Using
                 Catch ex As ApplicationException
                     LogManager.GetLogger().WriteToLog(Strings2.fcs(), Strings2.hze(), ex.Message)
                 Catch ex As Exception
