@@ -72,7 +72,7 @@ Partial Public Class MappingSettingsForm
                 columnStore.ColumnManager.MetadataColumns.Clear()
                 For Each lin As String In metadataColumnsTextBox.Lines
                     If columnStore.ColumnManager.MetadataColumns.Contains(lin.Trim) = False Then
-                        columnStore.ColumnManager.MetadataColumns.Add(lin)
+                        columnStore.ColumnManager.MetadataColumns.Add(lin.Trim)
                     End If
                 Next
 
@@ -116,7 +116,7 @@ Partial Public Class MappingSettingsForm
 
         Dim coll As New List(Of String)()
         For Each lin As String In metadataColumnsTextBox.Lines
-            coll.Add(lin)
+            coll.Add(lin.Trim)
         Next
         'Clear the columnstore
         columnStore = ColumnStoreManager.[New]()
