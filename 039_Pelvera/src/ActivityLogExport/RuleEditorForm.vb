@@ -13,8 +13,7 @@ Public Class RuleEditorForm
     Private ItemRuleSettings As ItemRuleSettings
 
     ''' <summary>
-    ''' Set in InitializeCustomMetadata to the rule list of the task type handled last; SaveRules
-    ''' appends to it.
+    ''' Set in InitializeCustomMetadata to the rule list of the task type handled last.
     ''' </summary>
     Private MetadataRules As List(Of MigrationRules)
 
@@ -221,12 +220,11 @@ Public Class RuleEditorForm
                 WebRuleSettings.ApplyMigrationCondition = (RulesList.Items.Count > 0)
                 WebRuleSettings.MigrateIfRuleSatisfied = Me.ImportRadioButton.Checked
 
-                ' MetadataRules was taken from this same WebMetadataRules property in
-                ' InitializeCustomMetadata, and this loop adds to it after the Clear above. Sub
+                ' This loop adds to the WebMetadataRules property after the Clear above. Sub
                 ' rules are dropped for web and list tasks; the dialog offers user-defined fields,
                 ' which create them, only for folder and item tasks.
                 For Each _Rule As RuleItem In Me.RulesList.Items
-                    MetadataRules.Add(New MigrationRules(_Rule.DisplayRule, _Rule.InternalRule))
+                    CurrentTaskSettings.WebMetadataRules.Add(New MigrationRules(_Rule.DisplayRule, _Rule.InternalRule))
                 Next
             End If
 
@@ -239,7 +237,7 @@ Public Class RuleEditorForm
                 ListRuleSettings.MigrateIfRuleSatisfied = Me.ImportRadioButton.Checked
 
                 For Each _Rule As RuleItem In Me.RulesList.Items
-                    MetadataRules.Add(New MigrationRules(_Rule.DisplayRule, _Rule.InternalRule))
+                    CurrentTaskSettings.ListMetadataRules.Add(New MigrationRules(_Rule.DisplayRule, _Rule.InternalRule))
                 Next
 
             End If
@@ -261,7 +259,7 @@ Public Class RuleEditorForm
                         rule.SubRules = New MetadataSubRules(_Rule.SubRules.DisplayName, _Rule.SubRules.InternalName, _Rule.SubRules.Operator, _Rule.SubRules.Value, _Rule.SubRules.Type, _Rule.SubRules.Relation)
                     End If
 
-                    MetadataRules.Add(rule)
+                    CurrentTaskSettings.FolderMetadataRules.Add(rule)
                 Next
 
             End If
@@ -280,7 +278,7 @@ Public Class RuleEditorForm
                         rule.SubRules = New MetadataSubRules(_Rule.SubRules.DisplayName, _Rule.SubRules.InternalName, _Rule.SubRules.Operator, _Rule.SubRules.Value, _Rule.SubRules.Type, _Rule.SubRules.Relation)
                     End If
 
-                    MetadataRules.Add(rule)
+                    CurrentTaskSettings.ItemMetadataRules.Add(rule)
                 Next
             End If
 
@@ -435,7 +433,7 @@ Public Class RuleEditorForm
 
     ''' <summary>
     ''' Loads each flagged task's rules into RulesList and restores the radio choice. It also binds
-    ''' the rule settings objects and MetadataRules that SaveRules writes to.
+    ''' the rule settings objects that SaveRules writes to, and MetadataRules.
     ''' </summary>
     Private Sub InitializeCustomMetadata(ByVal settings As TaskSettings)
         Try
@@ -1352,6 +1350,7 @@ Public Class RuleEditorForm
         If targetsearchForm.ShowDialog = Windows.Forms.DialogResult.OK Then
             InitializeMetadataFields(CurrentTaskSettings)
         End If
+        targetsearchForm.Dispose()
 
     End Sub
 
