@@ -125,7 +125,7 @@ Partial Class SiteTraversalForm
         Me.ActivateFeatureYesRadio.Name = Strings2.GetActivateFeatureYesName()
         Me.ActivateFeatureYesRadio.Size = New System.Drawing.Size(43, 17)
         Me.ActivateFeatureYesRadio.TabIndex = 0
-        Me.ActivateFeatureYesRadio.Text = Strings2.GetNoOptionText()
+        Me.ActivateFeatureYesRadio.Text = Strings2.GetYesOptionText()
         Me.ActivateFeatureYesRadio.UseVisualStyleBackColor = True
         '
         'ActivateFeatureNoRadio
@@ -137,7 +137,7 @@ Partial Class SiteTraversalForm
         Me.ActivateFeatureNoRadio.Size = New System.Drawing.Size(39, 17)
         Me.ActivateFeatureNoRadio.TabIndex = 1
         Me.ActivateFeatureNoRadio.TabStop = True
-        Me.ActivateFeatureNoRadio.Text = Strings2.GetYesOptionText()
+        Me.ActivateFeatureNoRadio.Text = Strings2.GetNoOptionText()
         Me.ActivateFeatureNoRadio.UseVisualStyleBackColor = True
         '
         'FeatureIcon
@@ -241,7 +241,7 @@ Partial Class SiteTraversalForm
         Me.CreateTopSiteYesButton.Name = Strings2.GetCreateTopSiteYesName()
         Me.CreateTopSiteYesButton.Size = New System.Drawing.Size(43, 17)
         Me.CreateTopSiteYesButton.TabIndex = 0
-        Me.CreateTopSiteYesButton.Text = Strings2.GetNoOptionText()
+        Me.CreateTopSiteYesButton.Text = Strings2.GetYesOptionText()
         Me.CreateTopSiteYesButton.UseVisualStyleBackColor = True
         '
         'CreateTopSiteNoButton
@@ -253,7 +253,7 @@ Partial Class SiteTraversalForm
         Me.CreateTopSiteNoButton.Size = New System.Drawing.Size(39, 17)
         Me.CreateTopSiteNoButton.TabIndex = 1
         Me.CreateTopSiteNoButton.TabStop = True
-        Me.CreateTopSiteNoButton.Text = Strings2.GetYesOptionText()
+        Me.CreateTopSiteNoButton.Text = Strings2.GetNoOptionText()
         Me.CreateTopSiteNoButton.UseVisualStyleBackColor = True
         '
         'TopSiteIcon
