@@ -86,6 +86,16 @@ Public Class TaskFolderService
             vprofileSettings.GUYpNZ().Dispose()
             vprofileSettings = Nothing
          End If
+
+         If (ltaskSettings IsNot Nothing) Then
+            If ltaskSettings.Mr5LDZ() IsNot Nothing Then
+               ltaskSettings.Mr5LDZ().Dispose()
+            End If
+            If ltaskSettings.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
+               ltaskSettings.__nf18de5a3aba2e245b67f739d().Dispose()
+            End If
+            ltaskSettings = Nothing
+         End If
       End Try
       Return isCopied
    End Function
