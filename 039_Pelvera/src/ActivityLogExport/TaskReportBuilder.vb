@@ -501,11 +501,11 @@ Namespace ActivityLogExport
                                 End If
                             Next
                             ' Drops the first two characters of the joined list. With no non-blank
-                            ' column names the builder is empty and Remove(0, 2) throws
-                            ' ArgumentOutOfRangeException. The Catch logs it, and the override row
-                            ' below is not written.
-                            columns.Remove(0, 2)
-                            AppendRow(ExportWizard.Strings2.huz(), columns.ToString())
+                            ' column names the builder is empty and the column row is left out.
+                            If columns.Length > 0 Then
+                                columns.Remove(0, 2)
+                                AppendRow(ExportWizard.Strings2.huz(), columns.ToString())
+                            End If
 
                     End Select
                     ' IIf evaluates both branches before choosing and returns Object, which is
@@ -544,10 +544,12 @@ Namespace ActivityLogExport
                                     views.AppendFormat(ExportWizard.Strings2.hut(), view.Trim())
                                 End If
                             Next
-                            ' Same rule as for columns: with no non-blank view names, Remove
-                            ' throws and the existing-view row below is not written.
-                            views.Remove(0, 2)
-                            AppendRow(ExportWizard.Strings2.huu(), views.ToString())
+                            ' Same rule as for columns: with no non-blank view names, the view
+                            ' row is left out.
+                            If views.Length > 0 Then
+                                views.Remove(0, 2)
+                                AppendRow(ExportWizard.Strings2.huu(), views.ToString())
+                            End If
 
                     End Select
 
@@ -1220,6 +1222,8 @@ Namespace ActivityLogExport
                     End Select
 
 
+                    EndTable()
+                    EndSection()
                     BeginSection()
                     AppendSectionTitle(ExportWizard.Strings2.hqv())
                     BeginMappingTable()
@@ -1331,6 +1335,8 @@ Namespace ActivityLogExport
 
                     ' The column list section is opened only when at least one column is mapped.
                     If columnMapping.ColumnMapping.columns.Count > 0 Then
+                        EndTable()
+                        EndSection()
                         BeginSection()
                         AppendSectionTitle(ExportWizard.Strings2.dcz())
                         BeginMappingTable()
@@ -1376,8 +1382,8 @@ Namespace ActivityLogExport
                     mReport.AppendLine(ExportWizard.Strings2.hqn())
                     mReport.AppendLine("")
                     ' The rows are fetched after the section and header row are written. If this
-                    ' throws, the section keeps only its header, the empty Catch discards the
-                    ' error without logging, and the Finally still closes the section. A Nothing
+                    ' throws, the section keeps only its header, the Catch logs the error, and
+                    ' the Finally still closes the section. A Nothing
                     ' or empty result also leaves just the header.
                     Dim rowsSections() As DataRow = listRuleSettings.GetMappings(varTask.ItemOptions.ReferenceTemplateName)
 
@@ -1389,7 +1395,7 @@ Namespace ActivityLogExport
                 End If
 
             Catch ex As Exception
-
+                Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hrb(), ex.Message)
             Finally
 
                 If hasRule Then
@@ -1422,8 +1428,7 @@ Namespace ActivityLogExport
 
                     mReport.AppendLine("")
                     ' Loaded after the header row is written. A failed load leaves a header-only
-                    ' section, which the Finally closes, and the empty Catch discards the error
-                    ' without logging.
+                    ' section, which the Finally closes, and the Catch logs the error.
                     columncreationoptionManager = Pelvera.XPlica.ColumnCreationOptionsmanager.__n7c6805c69d6f2747d1d935f8(varTask.Lookup.ColumnCreationOptionTemplateName)
                     For Each column As Pelvera.XPlica.ColumnOptions In columncreationoptionManager.columnOption.columns
                         ' The third and fourth cells depend on sourceType. For fic(), the source
@@ -1444,7 +1449,7 @@ Namespace ActivityLogExport
                 End If
 
             Catch ex As Exception
-
+                Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hrb(), ex.Message)
             Finally
 
                 If hasRule Then
@@ -1484,7 +1489,7 @@ Namespace ActivityLogExport
                 End If
 
             Catch ex As Exception
-
+                Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hrb(), ex.Message)
             Finally
 
                 If hasRule Then
@@ -1938,7 +1943,7 @@ Namespace ActivityLogExport
 
         Private Sub AppendFolderRules(ByVal varTask As TaskSettings)
             Try
-                If Not varTask.FolderMetadataRules Is Nothing Then
+                If Not varTask.FolderRuleSettings Is Nothing Then
                     Dim folderRuleSettings As Model.FolderRuleSettings = varTask.FolderRuleSettings
 
                     BeginSection()
