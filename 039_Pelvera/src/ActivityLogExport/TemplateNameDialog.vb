@@ -23,7 +23,7 @@ Public Class TemplateNameDialog
 
   Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveBtn.Click
     ' Checks run in order and only the first failing rule shows a message, so the store lookups
-    ' run only for a name that is non-empty and has no colon.
+    ' run only for a name that is non-empty and has no forbidden character.
     Dim isValidated As Boolean = False
     Dim exporterConfigName As String = TemplateNameText.Text
 
@@ -34,7 +34,7 @@ Public Class TemplateNameDialog
       MessageBox.Show("Sorry, Template name cannot be null!", "Export SharePoint Settings", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
       'should not contain forbidden character
-    ElseIf exporterConfigName.Contains(":") Then
+    ElseIf exporterConfigName.IndexOfAny(New Char() {"<"c, ">"c, ","c, ChrW(&HAE), ChrW(&H2019), ":"c, "\"c, "/"c, "*"c, "?"c, ChrW(&H201D), ChrW(&H201C), "|"c}) >= 0 Then
       MessageBox.Show("Sorry, The template name is invalid. The characters < > , ® ’ : \ / * ? " & ChrW(&H201D) & ", " & ChrW(&H201C) & " | are not permitted!", "Export SharePoint Settings", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
 
