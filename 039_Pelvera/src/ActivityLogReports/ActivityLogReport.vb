@@ -221,6 +221,7 @@ Partial Public Class ActivityLogReport
                         If reader.Item(ReportStrings.fbb()) IsNot DBNull.Value Then
                             Double.TryParse(CStr(reader.Item(ReportStrings.fbb())), thirdValue)
                         End If
+                        activityLevel = 0
                         If reader.Item(ReportStrings.gto()) IsNot DBNull.Value Then
                             Integer.TryParse(CStr(reader.Item(ReportStrings.gto())), activityLevel)
                         End If
@@ -288,13 +289,27 @@ Partial Public Class ActivityLogReport
     ''' </summary>
     Private Function CreateInfoIcon() As Icon
         Dim informationIconSize As Size = SystemInformation.SmallIconSize
-        Dim informationBmp As Bitmap = New Bitmap(informationIconSize.Width, informationIconSize.Height)
+        Using informationBmp As Bitmap = New Bitmap(informationIconSize.Width, informationIconSize.Height)
 
-        Using iconGraphics As Graphics = Graphics.FromImage(informationBmp)
-            iconGraphics.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            iconGraphics.DrawImage(SystemIcons.Information.ToBitmap(), New Rectangle(Point.Empty, informationIconSize))
+            Using iconGraphics As Graphics = Graphics.FromImage(informationBmp)
+                iconGraphics.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                Using systemBmp As Bitmap = SystemIcons.Information.ToBitmap()
+                    iconGraphics.DrawImage(systemBmp, New Rectangle(Point.Empty, informationIconSize))
+                End Using
+            End Using
+            Dim hIcon As IntPtr = informationBmp.GetHicon()
+            Using tempIcon As Icon = Icon.FromHandle(hIcon)
+                CreateInfoIcon = CType(tempIcon.Clone(), Icon)
+            End Using
+            Try
+                DestroyIcon(hIcon)
+            Catch ex As DllNotFoundException
+                ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+            Catch ex As EntryPointNotFoundException
+            End Try
         End Using
-        CreateInfoIcon = Icon.FromHandle(informationBmp.GetHicon())
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 End Class
 End Namespace
