@@ -120,9 +120,10 @@ Partial Public Class ActivityLogReport2
                                 ' VB "/" divides as Double, so 25 of 100 rows reports 25 rather
                                 ' than 0.
                                 ReportHost.__na8681e1addc28b345904a4d2(e.ProcessText, lnStartIndex / lnPageSize * 100)
-                                ' Cancelling leaves only this page's row loop. The outer loop is
-                                ' still governed by bRunning and TotalRowCount.
+                                ' Cancelling leaves this page's row loop and clears bRunning, so
+                                ' the outer loop starts no further page.
                                 If ReportHost.__n63503696df3665f66c9c53e2() Then
+                                    bRunning = False
                                     Exit While
                                 End If
                             End While
@@ -257,6 +258,7 @@ Partial Public Class ActivityLogReport2
                             lnStartIndex = lnStartIndex + 1
                             ReportHost.__na8681e1addc28b345904a4d2(e.ProcessText, lnStartIndex / lnPageSize * 100)
                             If ReportHost.__n63503696df3665f66c9c53e2() Then
+                                bRunning = False
                                 Exit While
                             End If
                         End While
