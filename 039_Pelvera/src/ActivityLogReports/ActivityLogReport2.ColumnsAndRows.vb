@@ -54,7 +54,7 @@ Partial Public Class ActivityLogReport2
             ' open all lead to the single "no records" row.
             If hasRec And pagesize > 0 And Not dr Is Nothing Then
                 ' The loop condition only ends paging when TotalRowCount reaches zero or a failed
-                ' page clears hasRec; running out of rows ends just the inner loop.
+                ' or cancelled page clears hasRec; running out of rows ends just the inner loop.
                 While operation.TotalRowCount > 0 And hasRec
                     Try
                         operation.OnBeginPage()
@@ -82,9 +82,9 @@ Partial Public Class ActivityLogReport2
                             ' The / operator divides as Double, so the fraction is not cut to zero
                             ' first: 50 rows into a page of 200 gives 0.25 * 100 = 25.
                             ReportHost.UpdateProgress(operation.ProcessText, CInt((pageIndex / pagesize) * 100))
-                            ' Exit While leaves only the inner page loop; the Finally below still
-                            ' calls OnEndPage.
-                            If ReportHost.IsCancelled() Then Exit While
+                            ' Clearing hasRec stops the outer loop too; Exit While leaves the inner
+                            ' page loop, and the Finally below still calls OnEndPage.
+                            If ReportHost.IsCancelled() Then hasRec = False : Exit While
                         End While
                     Catch ex As Exception
                         ' Clearing hasRec stops the outer loop after a page that threw.
