@@ -210,6 +210,7 @@ Partial Public Class ActivityLogReport2
                         If _Reader.Item(ReportStrings.fbb()) IsNot System.DBNull.Value Then
                             Double.TryParse(_Reader.Item(ReportStrings.fbb()), blueValue)
                         End If
+                        translationflag = 0
                         If _Reader.Item(ReportStrings.gto()) IsNot System.DBNull.Value Then
                             Integer.TryParse(_Reader.Item(ReportStrings.gto()), translationflag)
                         End If
