@@ -384,7 +384,7 @@ Partial Public Class PermissionsForm
             Dim serverListRow As DataRow = cachedRows.Rows.Find(strServerListName)
             If Not serverListRow Is Nothing Then
                 ' The default button is No, so pressing Enter keeps the existing mapping.
-                Dim result As Windows.Forms.DialogResult = Windows.Forms.MessageBox.Show(ReportStrings.UpdateMappingPrefix() & serverListRow.Item(1) & ReportStrings.UpdateMappingTo() & ReportStrings.UpdateMappingSeparator() & ReportStrings.UpdateMappingSeparator() & ReportStrings.UpdateMappingQuestion(), ReportStrings.ConfirmCaption(), Windows.Forms.MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Question, Windows.Forms.MessageBoxDefaultButton.Button2)
+                Dim result As Windows.Forms.DialogResult = Windows.Forms.MessageBox.Show(ReportStrings.UpdateMappingPrefix() & serverListRow.Item(1) & ReportStrings.UpdateMappingTo() & strMappedName & ReportStrings.UpdateMappingSeparator() & ReportStrings.UpdateMappingSeparator() & ReportStrings.UpdateMappingQuestion(), ReportStrings.ConfirmCaption(), Windows.Forms.MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Question, Windows.Forms.MessageBoxDefaultButton.Button2)
                 If result = Windows.Forms.DialogResult.Yes Then
                     serverListRow.Item(1) = strMappedName
                 End If
@@ -546,9 +546,12 @@ Partial Public Class PermissionsForm
     End Sub
     Private Sub mappingGrid_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         Dim row As DataRow
-        ' Always reads the first row of mappingTable, whichever cell was clicked. Column 0 goes to
+        ' Reads the row of mappingTable at the clicked row index, if there is one. Column 0 goes to
         ' summaryBox and column 1 to checkedNameBox.
-        row = mappingTable.Rows(0)
+        row = Nothing
+        If e.RowIndex >= 0 AndAlso e.RowIndex < mappingTable.Rows.Count Then
+            row = mappingTable.Rows(e.RowIndex)
+        End If
         If Not row Is Nothing Then
             Dim listname As String = row.Item(0).ToString
             Dim tablename As String = row.Item(1).ToString
