@@ -424,7 +424,7 @@ Namespace ActivityLogReports
                         settingsMapping.MetadataSettings.ImportFolderModifiedBy = False
                         settingsMapping.MetadataSettings.FolderModifiedByOptions = SystemUserUpdateOptions.DoNotUpdate
                 End Select
-                settingsMapping.MetadataSettings.AlternateFolderCreatedByType = CType(Integer.Parse(CStr(lvItem.SubItems(3).Tag)), AlternatevlaueType)
+                settingsMapping.MetadataSettings.AlternateFolderModifiedByType = CType(Integer.Parse(CStr(lvItem.SubItems(3).Tag)), AlternatevlaueType)
                 settingsMapping.MetadataSettings.AlternateFolderModifiedBy = mappingCol
             Catch ex As Exception
                 LogService.Current.WriteToLog(resManager.GetString(STRLOGCAT_EXTXPIMPORT), resManager.GetString(STRLOGACTION_SBCFLMODDBY), ex.Message)
