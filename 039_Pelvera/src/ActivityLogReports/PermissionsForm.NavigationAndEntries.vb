@@ -349,16 +349,16 @@ Partial Public Class PermissionsForm
                 m_objColumnStore.ColumnManager.SourceSharePointColumns.Clear()
                 Dim line As String
                 For Each line In txtSharepointColumns.Lines
-                    ' The check uses the trimmed line, but the line is added as typed.
+                    ' The check uses the trimmed line, and the line is added trimmed.
                     If Not m_objColumnStore.ColumnManager.SourceSharePointColumns.Contains(line.Trim) Then
-                        m_objColumnStore.ColumnManager.SourceSharePointColumns.Add(line)
+                        m_objColumnStore.ColumnManager.SourceSharePointColumns.Add(line.Trim)
                     End If
                 Next
                 m_objColumnStore.ColumnManager.MetadataColumns.Clear()
                 Dim mline As String
                 For Each mline In txtMetadataColumns.Lines
                     If Not m_objColumnStore.ColumnManager.MetadataColumns.Contains(mline.Trim) Then
-                        m_objColumnStore.ColumnManager.MetadataColumns.Add(mline)
+                        m_objColumnStore.ColumnManager.MetadataColumns.Add(mline.Trim)
                     End If
                 Next
                 m_objColumnStore.__nae8954d00b42c4f72eb3491d()
@@ -413,9 +413,9 @@ Partial Public Class PermissionsForm
     Private Sub OnDeleteEntryClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             If dgCustomFields.Rows.Count > 0 Then
-                ' SelectedRows(0) throws when rows exist but none is selected. The Catch logs it,
-                ' and the Finally still refreshes the buttons.
-                Dim selectedRow As DataGridViewRow = dgCustomFields.SelectedRows(0)
+                ' When rows exist but none is selected, selectedRow is Nothing and the user is told.
+                ' The Finally still refreshes the buttons.
+                Dim selectedRow As DataGridViewRow = If(dgCustomFields.SelectedRows.Count > 0, dgCustomFields.SelectedRows(0), Nothing)
 
                 If selectedRow IsNot Nothing Then
                     Dim sel As DataRow
