@@ -94,6 +94,7 @@ Partial Public Class PermissionsForm
                         ' Whether editing is allowed follows the selected node's text, read
                         ' through SelectedNodeText rather than e.Node.
                         If String.Equals(SelectedNodeText, ReportStrings.cvm, StringComparison.InvariantCultureIgnoreCase) Then
+                            Me.CmboboxDestinationPermission.Enabled = False
                             Me.TxtDestinationLevel.Enabled = False
                         Else
                             Me.CmboboxDestinationPermission.Enabled = True
@@ -154,6 +155,8 @@ Partial Public Class PermissionsForm
                             btnAddDest.Enabled = False
                             lblSrc.Enabled = False
                             btnDest.Enabled = False
+                            btnSrc.Enabled = False
+                            DtGridDestColumns.Enabled = False
                         End If
                         Me.btnGetSheetName.Text = ReportStrings.dbt
                         btnGetSheetName.Focus()
