@@ -74,7 +74,7 @@ Partial Friend Class ContentApprovalPage
             If (CType(Me.settings, Pelvera.XPlica.TaskBase).GetSourceType() = ResourceStrings.SourceTypeId()) Then
                 Me.canSetApproval = True
             Else
-                Me.canSetApproval = True
+                Me.canSetApproval = False
             End If
 
             Me.FolderGroupPanel.Enabled = Me.canSetApproval
