@@ -84,6 +84,7 @@ Friend Class FolderImportOptionsPage
 
             ' 1 - Create Root Folder
             NoRootFolderRadio.Checked = Not m_folderOptions.CreateRootFolder
+            CreateRootFolderRadio.Checked = m_folderOptions.CreateRootFolder
 
             ' 2 - ExportOptions
             If m_folderOptions.DoNotImportAnyContent Then
