@@ -248,6 +248,7 @@ Public Class MetadataLookupPage
         frmPreview.TotalNumberofRows = Me.rowCount
         frmPreview.TaskSettings = Me.taskSettings.Lookup
         frmPreview.ShowDialog()
+        frmPreview.Dispose()
         frmPreview = Nothing
         Me.FindForm.Refresh()
     End Sub
@@ -808,9 +809,9 @@ Public Class MetadataLookupPage
         'clear the combo, listbox
         Me.SheetComboBox.Items.Clear()
         Me.ColumnsList.Items.Clear()
+        Me.SelectAllCheckBox.Checked = False
         'select the none option
         Me.NoneOption.Checked = True
-        Me.SelectAllCheckBox.Checked = False
 
         'Disable following relevant controls
         Me.ColumnsPanel.Enabled = False
