@@ -366,6 +366,10 @@ Partial Friend Class MigrationItemPage
             MessageBox.Show(ex.Message, ApplicationServices.AppHost.GetInstance().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ApplicationServices.AppHost.GetInstance().WriteToLog(PageNameConstants.PAGE_NAME_ExportExportMigrationOptionsPage, ErrorMessages.msgFrmOptionsLoadFail, ex.Message)
 
+        Finally
+            If objFrmUpdateItem IsNot Nothing Then
+                objFrmUpdateItem.Dispose()
+            End If
         End Try
 
     End Sub
