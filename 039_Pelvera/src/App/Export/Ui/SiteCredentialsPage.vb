@@ -340,6 +340,7 @@ Friend Class SiteCredentialsPage
     Private Sub btnCredentialAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DestinationBrowseButton.Click, SourceBrowseButton.Click
         Dim frmAddCredential As New App.Levels.HelpDialog()
         frmAddCredential.ShowDialog(Me)
+        frmAddCredential.Dispose()
         GetStoredCredentialAliases()
         MyBase.IsDirty = True
     End Sub
