@@ -66,9 +66,9 @@ Friend Class SystemUserOptionsPage
             metadata = taskSettings.Metadata
             If (taskSettings.__n092b58ae8835945738faf618() = ResourceStrings.bac()) Then
                 isLocked = True
-                FolderOptionsPanel.Enabled = isLocked
-                FileOptionsPanel.Enabled = isLocked
-                FailSafePanel.Enabled = isLocked
+                FolderOptionsPanel.Enabled = Not isLocked
+                FileOptionsPanel.Enabled = Not isLocked
+                FailSafePanel.Enabled = Not isLocked
             Else
                 FolderOptionsPanel.Enabled = True
                 FileOptionsPanel.Enabled = True
