@@ -211,8 +211,9 @@ Partial Public Class WebServiceVerifyForm
     End Sub
 
     Private Sub ProfileManagerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
-        Dim frmManageProfile As ProfileManagerForm = New ProfileManagerForm()
-        frmManageProfile.ShowDialog(Me)
+        Using frmManageProfile As ProfileManagerForm = New ProfileManagerForm()
+            frmManageProfile.ShowDialog(Me)
+        End Using
         ' Reloads after the dialog closes so that added or removed profiles appear.
         LoadProfiles()
     End Sub
