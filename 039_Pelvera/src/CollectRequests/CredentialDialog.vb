@@ -151,8 +151,9 @@ Partial Public Class CredentialDialog
     End Sub
 
     Private Sub ProfileBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
-        Dim wizardIns = New SiteBrowserDialog
-        wizardIns.ShowDialog(Me)
+        Using wizardIns = New SiteBrowserDialog
+            wizardIns.ShowDialog(Me)
+        End Using
         ' The list is reloaded after the browser closes, whatever its result.
         GetCredentialProfiles()
     End Sub
