@@ -156,6 +156,7 @@ Partial Public Class LookupSettingsPage
         form.RecordCount = recordCount
         form.LookupSettings = currentTaskSettings.Lookup
         form.ShowDialog()
+        form.Dispose()
         form = Nothing
         Me.FindForm().Refresh()
     End Sub
