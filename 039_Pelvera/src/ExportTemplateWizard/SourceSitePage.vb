@@ -208,9 +208,13 @@ Public Class SourceSitePage
                 If m_ErrorMessage = String.Empty Then
                     ' On success the Tag takes the URL the server reports, not the typed one, and
                     ' Save stores that value.
-                    URLTextBox.Tag = m_objSPWeb.Url
+                    If m_objSPWeb IsNot Nothing Then
+                        URLTextBox.Tag = m_objSPWeb.Url
+                    Else
+                        URLTextBox.Tag = ""
+                    End If
                     ' m_Description comes from an ApplicationException during connecting. It is
-                    ' shown as a warning, but the Tag stays set, so the page still validates.
+                    ' shown as a warning, and the Tag stays set only when a web was connected.
                     If m_Description <> String.Empty Then
                         ShowValidationMessage(URLTextBox, m_Description, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         LogService.GetInstance().WriteToLog(LogStrings.ConnectSource, LogStrings.ConnectFailed, URLTextBox.Text, m_Description)
@@ -226,6 +230,7 @@ Public Class SourceSitePage
                 End If
             End If
         Catch exp As Exception
+            URLTextBox.Tag = ""
             ShowValidationMessage(URLTextBox, exp.Message, LogService.GetInstance().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             LogService.GetInstance().WriteToLog("ConnectView", LogStrings.ValidateFailed, exp.Message)
         End Try
@@ -428,7 +433,7 @@ Public Class SourceSitePage
                 ' A SOAP fault carries its server message in Detail. The exception's own Message
                 ' is used when Detail is empty.
                 If TypeOf exp.InnerException Is SoapException Then
-                    m_ErrorMessage = CType(exp.InnerException, SoapException).Detail.InnerText
+                    m_ErrorMessage = If(CType(exp.InnerException, SoapException).Detail IsNot Nothing, CType(exp.InnerException, SoapException).Detail.InnerText, String.Empty)
                     If String.IsNullOrEmpty(m_ErrorMessage) Then
                         m_ErrorMessage = exp.InnerException.Message
                     End If
@@ -448,8 +453,9 @@ Public Class SourceSitePage
     End Sub
 
     Private Sub BrowseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
-        Dim objSPOFrm As New SiteBrowserDialog
-        objSPOFrm.ShowDialog(Me)
+        Using objSPOFrm As New SiteBrowserDialog
+            objSPOFrm.ShowDialog(Me)
+        End Using
         LoadUserNames()
     End Sub
 
