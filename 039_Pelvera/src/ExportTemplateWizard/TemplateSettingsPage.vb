@@ -494,9 +494,10 @@ Friend Class TemplateSettingsPage
 
 
     Private Sub CheckServiceButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckServiceButton.Click
-        Dim fm As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
+        Using fm As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
 
-        fm.ShowDialog(Me)
+            fm.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub ManageTemplatesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageTemplatesButton.Click
@@ -516,6 +517,7 @@ Friend Class TemplateSettingsPage
 
         templatesForm = New ActivityLogReports.PermissionsForm(True)
         templatesForm.ShowDialog(Me)
+        templatesForm.Dispose()
 
         ' Reloads after the dialog because templates may have been added, renamed or deleted
         ' there. The order matters for the same reason as in Load.
