@@ -184,10 +184,12 @@ Namespace ExportWizard
                     If scheduleSettingsView.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
                         Me.IsDirty = True
                         scheduleSettingsView.DoDataExchange(False)
+                        scheduleSettingsView.Dispose()
                         scheduleSettingsView = Nothing
                         StoreSettings()
                         Return True
                     Else
+                        scheduleSettingsView.Dispose()
                         scheduleSettingsView = Nothing
                         Return False
                     End If
@@ -579,6 +581,7 @@ Namespace ExportWizard
                 currentTask.ScheduleSettings.HasPasswordChanged = True
                 scheduleSettingsView.DoDataExchange(False)
             End If
+            scheduleSettingsView.Dispose()
             scheduleSettingsView = Nothing
         End Sub
 
@@ -591,6 +594,7 @@ Namespace ExportWizard
                 scheduleAdvancedSettings.DoDataExchange(False)
                 UpdateScheduleSummary()
             End If
+            scheduleAdvancedSettings.Dispose()
             scheduleAdvancedSettings = Nothing
         End Sub
 
@@ -603,6 +607,7 @@ Namespace ExportWizard
                 scheduleMonthlySettings.DoDataExchange(False)
                 UpdateScheduleSummary()
             End If
+            scheduleMonthlySettings.Dispose()
             scheduleMonthlySettings = Nothing
         End Sub
 
@@ -1132,6 +1137,7 @@ Namespace ExportWizard
         Private Sub ManageProfiles_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MixedAccountButton.Click, DestinationAccountButton.Click, SourceAccountButton.Click
             Dim profileManager As New MetadataViewer.ProfileManagerForm
             profileManager.ShowDialog(Me)
+            profileManager.Dispose()
             ' Reloading resets each combo to its first profile, not to the profile chosen before.
             LoadCredentialProfiles()
             ClearError()
