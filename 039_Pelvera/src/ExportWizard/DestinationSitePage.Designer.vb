@@ -89,7 +89,7 @@ Partial Class DestinationSitePage
         'WarningIcon
         '
         Me.WarningIcon.Image = Global.My.Resources.Resources.ViewSampleFilesIcon2
-        Me.WarningIcon.Location = New System.Drawing.Point(534, 106)
+        Me.WarningIcon.Location = New System.Drawing.Point(60, 27)
         Me.WarningIcon.Name = "TipPictureBox"
         Me.WarningIcon.Size = New System.Drawing.Size(16, 16)
         Me.WarningIcon.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
