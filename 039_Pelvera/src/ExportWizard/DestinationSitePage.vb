@@ -241,7 +241,7 @@ Partial Public Class DestinationSitePage
                         If _sitesError = String.Empty Then
                             ' A saved destination that was not rechecked has no open connection,
                             ' so the stored URL is accepted as it is.
-                            If isDestinationExists AndAlso dest Is Nothing Then
+                            If isDestinationExists AndAlso Not IsDirty AndAlso dest Is Nothing Then
                                 SiteUrlTextBox.Tag = Me.m_taskSettings.DestinationSite.URL
                             Else
                                 If Not dest Is Nothing Then
