@@ -84,12 +84,14 @@ Partial Public Class ExportVersionPage
                 Case FileOptions.ExportVersionType.NVersion
                     SpecificRadio.Checked = True
                     NumberRadio.Checked = True
+                    numberValue = exportFileOptions.VersionNRange
                     NumberTextBox.Text = CStr(exportFileOptions.VersionNRange)
 
                 Case FileOptions.ExportVersionType.NDaysOld
                     SpecificRadio.Checked = True
                     ListedRadio.Checked = True
 
+                    numberValue = exportFileOptions.VersionNRange
                     ListedNumberTextBox.Text = CStr(exportFileOptions.VersionNRange)
             End Select
         Catch ex As Exception
