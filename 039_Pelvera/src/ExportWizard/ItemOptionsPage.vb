@@ -192,7 +192,7 @@ Partial Friend Class ItemOptionsPage
             ' Always XML, because the page offers no other reference column choice.
             Me.taskSettings.ItemOptions.ReferenceColumnOption = Pelvera.XPlica.Exporting.Model.ReferenceColumnOption.XML
 
-            Me.taskSettings.ItemOptions.ReferenceTemplateName = Me.ReferenceTemplateComboBox.SelectedItem.ToString()
+            Me.taskSettings.ItemOptions.ReferenceTemplateName = Convert.ToString(Me.ReferenceTemplateComboBox.SelectedItem)
             ' Falls back to the default when the selected item's text is empty.
             If String.IsNullOrEmpty(Me.taskSettings.ItemOptions.ReferenceTemplateName) Then
 
@@ -378,11 +378,12 @@ Partial Friend Class ItemOptionsPage
         Dim currentTemplate As String = Me.ReferenceTemplateComboBox.Text
         ' The dialog result is ignored, and the template list is reloaded whether the dialog was
         ' accepted or cancelled.
-        Dim changeTemplateInstanceOption As New ActivityLogExport.MappingSettingsForm(True)
-        changeTemplateInstanceOption.ShowDialog(Me)
+        Using changeTemplateInstanceOption As New ActivityLogExport.MappingSettingsForm(True)
+            changeTemplateInstanceOption.ShowDialog(Me)
+        End Using
         Me.processStatusUpdater.StartProcess(Me, "GetSharePointData", Nothing)
         Me.ReferenceTemplateComboBox.SelectedIndex = Me.ReferenceTemplateComboBox.FindStringExact(currentTemplate)
-        If Me.ReferenceTemplateComboBox.SelectedIndex = -1 Then
+        If Me.ReferenceTemplateComboBox.SelectedIndex = -1 AndAlso Me.ReferenceTemplateComboBox.Items.Count > 0 Then
             Me.ReferenceTemplateComboBox.SelectedIndex = 0
         End If
 
