@@ -574,8 +574,9 @@ Public Class MappingTemplatesPage
     Private permissionMappingSettings As Pelvera.XPlica.UserMappingSettings
     Private Sub CheckServiceButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckServiceButton.Click
 
-        Dim frmCheckWSAvbty As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
-        frmCheckWSAvbty.ShowDialog(Me)
+        Using frmCheckWSAvbty As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
+            frmCheckWSAvbty.ShowDialog(Me)
+        End Using
     End Sub
 
 
@@ -590,8 +591,9 @@ Public Class MappingTemplatesPage
         Dim selectedPermissionTemplate As String = PermissionMappingCombo.Text
 
 
-        Dim templateForm As New ActivityLogExport.MappingSettingsForm(True)
-        templateForm.ShowDialog(Me)
+        Using templateForm As New ActivityLogExport.MappingSettingsForm(True)
+            templateForm.ShowDialog(Me)
+        End Using
 
         ' The same dtf-then-fyd order as in Load. The editor may have added, renamed or deleted
         ' template files.
