@@ -162,7 +162,7 @@ Public Class MetadataLookupPage : Inherits WizardViews.WizardPageBase
             Me.FilePathBox.Text = Me.FileDialog.FileName
             Me.ClearButton.Enabled = True
             Me.StatusLabel.Text = String.Empty
-            If (Me.GetControlText(Me.FilePathBox) = String.Empty) Then
+            If (Me.GetControlText(Me.FilePathBox) <> String.Empty) Then
                 Me.CheckMetadataSheet()
             End If
             ' This can uncheck the batch box. isBrowsing is still True here, so the uncheck does
@@ -187,6 +187,7 @@ Public Class MetadataLookupPage : Inherits WizardViews.WizardPageBase
         formMetadataDateFormatSelector.TotalRowCount = Me.rowCount
         formMetadataDateFormatSelector.Source = Me.settings.Lookup
         formMetadataDateFormatSelector.ShowDialog()
+        formMetadataDateFormatSelector.Dispose()
         formMetadataDateFormatSelector = Nothing
         Me.FindForm.Refresh()
     End Sub
