@@ -275,12 +275,13 @@ Public Partial Class MigrationRulesPage
             ' Each list is cleared first and rebuilt only when its conditional radio is checked,
             ' so choosing copy-everything always saves an empty list for that level.
             Me._migrationTaskSettings.WebMetadataRules.Clear()
+            Me._webRuleSettings.ApplyMigrationCondition = False
             ' Web, list and folder also need at least one rule in the box. The item level below
             ' rebuilds on the radio alone, so an empty item box saves an empty list with
             ' ApplyMigrationCondition set to True.
             If (WebConditionalRadio.Checked And WebRulesBox.Items.Count > 0) Then
-                ' ApplyMigrationCondition is only ever assigned True in this method. Switching
-                ' back to copy-everything leaves the stored value as it was.
+                ' Each level's ApplyMigrationCondition is reset to False before its list is
+                ' rebuilt, so switching back to copy-everything stores False for that level.
                 Me._webRuleSettings.ApplyMigrationCondition = True
                 For Each rsi As RuleItem In WebRulesBox.Items
                     webRuleSettings = New Model.MigrationRules(rsi.DisplayName, rsi.Name)
@@ -294,6 +295,7 @@ Public Partial Class MigrationRulesPage
                 Next
             End If
             Me._migrationTaskSettings.ListMetadataRules.Clear()
+            Me._listRuleSettings.ApplyMigrationCondition = False
             If (ListConditionalRadio.Checked And ListRulesBox.Items.Count > 0) Then
                 Me._listRuleSettings.ApplyMigrationCondition = True
                 For Each rsi As RuleItem In ListRulesBox.Items
@@ -308,6 +310,7 @@ Public Partial Class MigrationRulesPage
                 Next
             End If
             Me._migrationTaskSettings.FolderMetadataRules.Clear()
+            Me._folderRuleSettings.ApplyMigrationCondition = False
             If (FolderConditionalRadio.Checked And FolderRulesBox.Items.Count > 0) Then
                 Me._folderRuleSettings.ApplyMigrationCondition = True
                 For Each rsi As RuleItem In FolderRulesBox.Items
@@ -322,6 +325,7 @@ Public Partial Class MigrationRulesPage
                 Next
             End If
             Me._migrationTaskSettings.ItemMetadataRules.Clear()
+            Me._itemRuleSettings.ApplyMigrationCondition = False
             If (ItemConditionalRadio.Checked) Then
                 Me._itemRuleSettings.ApplyMigrationCondition = True
                 For Each rsi As RuleItem In ItemRulesBox.Items
@@ -432,6 +436,8 @@ Public Partial Class MigrationRulesPage
         Catch ex As System.Exception
             Global.Logging.LogManager.GetLogger().WriteToLog(Strings2.geg, Strings2.geo, ex.Message)
 
+        Finally
+            If frm IsNot Nothing Then frm.Dispose()
         End Try
 
 
@@ -471,6 +477,8 @@ Public Partial Class MigrationRulesPage
         Catch ex As System.Exception
             Global.Logging.LogManager.GetLogger().WriteToLog(Strings2.geg, Strings2.gek, ex.Message)
 
+        Finally
+            If frm IsNot Nothing Then frm.Dispose()
         End Try
     End Sub
     Private Sub FolderEditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FolderEditButton.Click
@@ -508,6 +516,8 @@ Public Partial Class MigrationRulesPage
         Catch ex As System.Exception
             Global.Logging.LogManager.GetLogger().WriteToLog(Strings2.geg, Strings2.geh, ex.Message)
 
+        Finally
+            If frm IsNot Nothing Then frm.Dispose()
         End Try
     End Sub
 
@@ -545,6 +555,8 @@ Public Partial Class MigrationRulesPage
         Catch ex As System.Exception
             Global.Logging.LogManager.GetLogger().WriteToLog(Strings2.gec, Strings2.ged, ex.Message)
 
+        Finally
+            If frm IsNot Nothing Then frm.Dispose()
         End Try
     End Sub
 
