@@ -493,7 +493,7 @@ Namespace ExportWizard
                 ' the detail is empty.
                 If ex.InnerException IsNot Nothing Then
                     If TypeOf (ex.InnerException) Is System.Web.Services.Protocols.SoapException Then
-                        XPlicaWebError = DirectCast(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
+                        XPlicaWebError = If(DirectCast(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, DirectCast(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
                         If String.IsNullOrEmpty(XPlicaWebError) Then
                             XPlicaWebError = ex.InnerException.Message
                         End If
