@@ -242,8 +242,9 @@ Friend Class SharePointColumnsPage
         ' selection to the default entry.
         Dim contents As String = TemplateComboBox.Text
 
-        Dim dialog As New ActivityLogExport.MappingSettingsForm(True)
-        dialog.ShowDialog(Me)
+        Using dialog As New ActivityLogExport.MappingSettingsForm(True)
+            dialog.ShowDialog(Me)
+        End Using
 
         processStatusUpdater.ReportStatus(Me, Strings2.GetLoadTemplatesStatus(), Nothing)
 
@@ -270,7 +271,7 @@ Friend Class SharePointColumnsPage
                         If (filesList.Length > 0) Then
                             For Each file As String In filesList
                                 Dim f As New FileInfo(file)
-                                Dim ItemName As String = f.Name.Replace(f.Extension, "")
+                                Dim ItemName As String = System.IO.Path.GetFileNameWithoutExtension(f.Name)
                                 TemplateComboBox.Items.Add(ItemName)
                             Next
                         End If
