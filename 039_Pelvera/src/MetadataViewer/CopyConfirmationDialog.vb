@@ -24,7 +24,9 @@ Namespace MetadataViewer
 
             ' Convert the Question Mark icon to bitmap and assign its value to the 
             ' Property that you wish to set.
-            QueryTypePictureBox.Image = New Icon(SystemIcons.Question, 16, 16).ToBitmap
+            Using questionIcon As New Icon(SystemIcons.Question, 16, 16)
+                QueryTypePictureBox.Image = questionIcon.ToBitmap
+            End Using
         End Sub
 
         Private Sub CopyButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyButton.Click
