@@ -107,7 +107,7 @@ Partial Public Class CredentialsForm
         ' treats Nothing as different from the marker.
         If CredentialStore.CredentialExists(UsrName) AndAlso String.Compare(Strings2.CurrentUserCredentialTag(), CStr(PasswordBox.Tag), StringComparison.InvariantCultureIgnoreCase) <> 0 Then
             CredentialStore.UpdateCredentialInternal(UsrName, Password)
-        Else
+        ElseIf Not CredentialStore.CredentialExists(UsrName) Then
             CredentialStore.AddCredential(UsrName, Password)
         End If
     End Sub
@@ -223,7 +223,8 @@ Partial Public Class CredentialsForm
             End Select
         End Get
         Set(ByVal value As SPAuthenticationMode)
-            ' Claims has no case, so setting it leaves the current selection unchanged.
+            ' The indexes follow the order of the items in AuthenticationBox; Claims has no item,
+            ' so it clears the selection, which the getter reads as Claims.
             Select Case value
                 Case SPAuthenticationMode.Default
                     AuthenticationBox.SelectedIndex = 0
@@ -231,6 +232,8 @@ Partial Public Class CredentialsForm
                     AuthenticationBox.SelectedIndex = 1
                 Case SPAuthenticationMode.Forms
                     AuthenticationBox.SelectedIndex = 2
+                Case SPAuthenticationMode.Claims
+                    AuthenticationBox.SelectedIndex = -1
             End Select
         End Set
     End Property
