@@ -7,7 +7,9 @@ Public Class FolderImportDialog
         ' When this is False, the options and OK are disabled on Shown, so the dialog can only be
         ' cancelled.
         AddEnabled = enableControls
-        FolderDescriptionPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap
+        Using infoIcon As New System.Drawing.Icon(SystemIcons.Information, 16, 16)
+            FolderDescriptionPictureBox.Image = infoIcon.ToBitmap
+        End Using
         CreateTopLevelFolderPanelControl.Visible = False
         YesToCreateOption.Visible = showCreateOption
         NoToCreateOption.Visible = showCreateOption
