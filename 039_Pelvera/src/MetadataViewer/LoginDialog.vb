@@ -196,8 +196,9 @@ Public Class LoginDialog
     ''' profiles may have been added or removed.
     ''' </summary>
     Private Sub SourceProfileBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SourceProfileBrowseButton.Click, DestinationBrowseButton.Click
-        Dim form As ProfileManagerForm = New ProfileManagerForm()
-        form.ShowDialog(Me)
+        Using form As ProfileManagerForm = New ProfileManagerForm()
+            form.ShowDialog(Me)
+        End Using
         LoadProfiles()
     End Sub
 
@@ -245,6 +246,7 @@ Public Class LoginDialog
 
             ' An empty profile name is treated the same as the current user.
             If (String.Compare(sUserName, SourceProfileName, StringComparison.InvariantCultureIgnoreCase) = 0 Or String.IsNullOrEmpty(SourceProfileName)) Then
+                SourceProfileName = sUserName
                 Me.IsSourceCurrentUser = True
             Else
                 Me.IsSourceCurrentUser = False
@@ -266,6 +268,7 @@ Public Class LoginDialog
 
             ' Same handling as the source side.
             If (String.Compare(sDestUserName, DestinationProfileName, StringComparison.InvariantCultureIgnoreCase) = 0 Or String.IsNullOrEmpty(DestinationProfileName)) Then
+                DestinationProfileName = sDestUserName
                 Me.IsDestinationCurrentUser = True
             Else
                 Me.IsDestinationCurrentUser = False
