@@ -155,6 +155,7 @@ Partial Class MetadataBrowserForm
         '
         'OkButton
         '
+        Me.OkButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.OkButton.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.OkButton.Location = New System.Drawing.Point(576, 492)
         Me.OkButton.Name = ExportWizard.Strings2.ffp()
