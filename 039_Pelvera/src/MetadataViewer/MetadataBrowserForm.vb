@@ -274,8 +274,8 @@ Partial Public Class MetadataBrowserForm
             rowNo = resultTableValue.Rows.Count
 
             ' Columns are built only when the grid has none, so later pages reuse the first page's
-            ' columns. Row data is copied by position, so every page must keep the same column
-            ' order.
+            ' columns. Row data is copied by grid column name, so every page must keep the same
+            ' columns.
             If Me.MetadataDataGridView.ColumnCount = 0 Then
                 'Add columns to datagrid
                 For Each column As DataColumn In resultTableValue.Columns
@@ -320,9 +320,9 @@ Partial Public Class MetadataBrowserForm
                 row = resultTableValue.Rows(i - 1)
 
                 'Create object array to add to datagrid
-                data = New Object(0 To totalColumn - 1) {}
-                For dataSize = 0 To totalColumn - 1 Step 1
-                    data(dataSize) = row(dataSize)
+                data = New Object(0 To MetadataDataGridView.ColumnCount - 1) {}
+                For dataSize = 0 To MetadataDataGridView.ColumnCount - 1 Step 1
+                    data(dataSize) = row(MetadataDataGridView.Columns(dataSize).Name)
                 Next
 
                 'Add row to datagrid
@@ -348,15 +348,15 @@ Partial Public Class MetadataBrowserForm
 
             AppHost.GridHelper.LockWindowPainting(IntPtr.Zero)
 
-            ' This runs in Finally, outside the Catch. Every grid row needs a numeric value in
-            ' this column and in the fer column, because a Nothing cell or non-numeric text throws
-            ' here. The sums cover only the rows in the grid and are rounded to 2 places.
+            ' This runs in Finally, outside the Catch. Empty cells in this column and in the fer
+            ' column count as 0; non-numeric text throws here. The sums cover only the rows in
+            ' the grid and are rounded to 2 places.
             If MetadataDataGridView.Columns.Contains(ExportWizard.Strings2.ffb()) Then
                 Dim totalSize As Double = 0
                 Dim fileCount As Double = 0
                 For Each r As DataGridViewRow In MetadataDataGridView.Rows
-                    totalSize += Convert.ToDouble(r.Cells(ExportWizard.Strings2.ffb()).Value.ToString())
-                    fileCount += Convert.ToDouble(r.Cells(ExportWizard.Strings2.fer()).Value.ToString())
+                    totalSize += CellValueToDouble(r.Cells(ExportWizard.Strings2.ffb()).Value)
+                    fileCount += CellValueToDouble(r.Cells(ExportWizard.Strings2.fer()).Value)
                 Next
                 StorageLabel.Text = ExportWizard.Strings2.ffc() & Math.Round(fileCount, 2) & ExportWizard.Strings2.ffd() & System.Environment.NewLine &
                     ExportWizard.Strings2.ffe() & Math.Round(totalSize, 2) & ExportWizard.Strings2.ffd()
@@ -451,6 +451,14 @@ Partial Public Class MetadataBrowserForm
         Me.MetadataDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         AppHost.GridHelper.__n7a91232eaadbc23fdccf0215(MetadataDataGridView)
     End Sub
+
+    Private Function CellValueToDouble(ByVal value As Object) As Double
+        Dim text As String = Convert.ToString(value)
+        If String.IsNullOrEmpty(text) Then
+            Return 0
+        End If
+        Return Convert.ToDouble(text)
+    End Function
 #End Region
 
     Private Delegate Function AddColumnDelegate(ByVal columnName As String, ByVal caption As String) As Integer
