@@ -131,7 +131,7 @@ Partial Public Class MetadataSelectionForm
                         Me.MetadataGrid.Rows.Item(i).Cells(4).Value = item.Item(Strings2.StoragePath())
                         Me.MetadataGrid.Rows.Item(i).Cells(5).Value = item.Item(Strings2.SourcePortAddress())
                         Me.MetadataGrid.Rows.Item(i).Cells(6).Value = item.Item(Strings2.DestinationPortAddress())
-                        Me.MetadataGrid.Rows.Item(i).Cells(7).Value = item.Item(Strings2.SourceType())
+                        Me.MetadataGrid.Rows.Item(i).Cells(7).Value = item.Item(Strings2.SourceTotalObjects())
                     Next
                     Dim strDelimiter As String
                     strDelimiter = MessageResourcesNamespace.MessageResources.GetDelimiter()
@@ -212,7 +212,7 @@ Partial Public Class MetadataSelectionForm
 
     Private Sub MetadataDataGridView_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles MetadataGrid.CellClick
 
-        If MetadataGrid.CurrentRow Is Nothing Then
+        If MetadataGrid.CurrentRow Is Nothing OrElse e.RowIndex < 0 Then
             Return
         End If
 
