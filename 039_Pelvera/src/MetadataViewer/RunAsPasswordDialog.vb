@@ -53,9 +53,10 @@ Public Class RunAsPasswordDialog
 
                 End If
             Catch ex As Exception
-                ' Failures are only logged and the user sees no message. The dialog stays open
+                ' Failures are logged and shown to the user. The dialog stays open
                 ' with its result unchanged.
                 Logging.LogManager.GetLogger().WriteToLog(Strings2.GetFormName(), Strings2.GetCreateCredentialAction(), ex.Message)
+                MessageBox.Show(ex.Message, Strings2.GetApplicationName(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End If
@@ -70,7 +71,7 @@ Public Class RunAsPasswordDialog
             If (UserNameBox.Text.Trim.StartsWith(Strings2.GetDomainSeparator())) = True Then GoTo Display
             If (UserNameBox.Text.Trim.EndsWith(Strings2.GetDomainSeparator())) = True Then GoTo Display
             If (UserNameBox.Text.Trim.EndsWith(Strings2.GetQuoteMark())) = True Then GoTo Display
-            If (UserNameBox.Text.StartsWith(Strings2.GetQuoteMark())) = True Then GoTo Display
+            If (UserNameBox.Text.Trim.StartsWith(Strings2.GetQuoteMark())) = True Then GoTo Display
         Else
             GoTo Display
         End If
