@@ -306,7 +306,7 @@ Namespace MetadataViewer
         ''' checked afterwards.
         ''' </summary>
         Private Sub OnCustomFilterClick(ByVal sender As Object, ByVal e As System.EventArgs)
-            Dim filterDialog As New ActivityLogExport.FieldValueDialog
+            Using filterDialog As New ActivityLogExport.FieldValueDialog
             If filterDialog.ShowDialog() = DialogResult.OK Then
                 Me.FileMenuItem.Checked = False
                 Me.EditMenuItem.Checked = False
@@ -318,6 +318,7 @@ Namespace MetadataViewer
                 Me.PrimaryTree.RefreshNode(Me.PrimaryTree.SelectedNode)
                 Me.UpdateSelectionCount(Me.ContentView, Me.StatusToolLabel)
             End If
+            End Using
         End Sub
 
         ''' <summary>
@@ -508,8 +509,8 @@ Namespace MetadataViewer
                 If Not String.Compare(fv, urlFilter, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                     Dim node As SiteContent.ContentNode = Nothing
                     Try
-                        node = lookupService.GetItem(fv)
-                        ' The path passes only if lookupService finds a node that is a list. A
+                        node = secondaryLookupService.GetItem(fv)
+                        ' The path passes only if secondaryLookupService finds a node that is a list. A
                         ' missing node or a non-list node shows a message and returns False.
                         If node IsNot Nothing AndAlso node.IsList() Then
                             Return True
