@@ -315,9 +315,9 @@ Partial Public Class SharePointBrowserForm
 
             table = _taskSettings.GetContentTree().ContentTable
 
-            ' The path is placed into the filter text as it is. If that makes the expression
-            ' invalid, Select throws and the failure is only logged, so no entry is added.
-            structureRow = table.Select(ResourceStrings.Strings2.RowFilterPrefix() & treenodePath & ResourceStrings.Strings2.RowFilterSuffix())
+            ' Apostrophes in the path are doubled so it stays a valid literal in the filter text.
+            ' If the expression is still invalid, Select throws and the failure is only logged.
+            structureRow = table.Select(ResourceStrings.Strings2.RowFilterPrefix() & treenodePath.Replace("'", "''") & ResourceStrings.Strings2.RowFilterSuffix())
 
             ' An entry is added to the secondary tree only when no content row matches, so paths
             ' already in the content table are not added twice.
@@ -341,7 +341,7 @@ Partial Public Class SharePointBrowserForm
             FilterDropDown.Enabled = AllowExpand
             ExtraActionsButton.Enabled = AllowExpand
 
-            ToolbarOpenButton.Enabled = Not (treeNode Is PrimaryTree.TopNode)
+            ToolbarOpenButton.Enabled = PrimaryTree.SelectedNode.Parent IsNot Nothing
 
             ' Node types 64 and below clear the tab title.
             If treeNode.NodeType <= 64 Then GeneralTabPage.Text = ResourceStrings.Strings2.EmptyText()
@@ -359,7 +359,7 @@ Partial Public Class SharePointBrowserForm
             LanguageDropDown.Enabled = AllowExpand
             SortDropDown.Enabled = AllowExpand
 
-            ToolbarPasteButton.Enabled = Not (treeNode Is SecondaryTree.TopNode)
+            ToolbarPasteButton.Enabled = SecondaryTree.SelectedNode.Parent IsNot Nothing
 
             If treeNode.NodeType <= 64 Then SecondTabPage.Text = ResourceStrings.Strings2.EmptyText()
 
@@ -399,9 +399,12 @@ Partial Public Class SharePointBrowserForm
 
             processStatusUpdater.UpdateItemName(ResourceStrings.Strings2.UndoingChangesText())
 
-            ' Only the content table is rolled back; pending deletions in the relation table from
-            ' ClearSecondaryRows stay pending.
+            ' Both tables are rolled back; the relation table may be Nothing, so it is checked
+            ' before use.
             _taskSettings.GetContentTree().ContentTable.RejectChanges()
+            If _taskSettings.GetSecondaryTree().GetRelationTable() IsNot Nothing Then
+                _taskSettings.GetSecondaryTree().GetRelationTable().RejectChanges()
+            End If
 
         ElseIf retValue = ResourceStrings.Strings2.ProcessRowsKey() Then
 
@@ -565,7 +568,7 @@ Partial Public Class SharePointBrowserForm
 
                 NavigatePrimaryPath(txtPath)
 
-            ElseIf String.Equals(txtPath, MainTextBox.Text, StringComparison.InvariantCultureIgnoreCase) Then
+            ElseIf String.Equals(txtPath, MainTextBox.Text, StringComparison.InvariantCultureIgnoreCase) And Not isSource Then
 
                 NavigateSecondaryPath(txtPath)
 
