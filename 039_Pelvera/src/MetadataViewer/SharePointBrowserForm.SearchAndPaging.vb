@@ -88,7 +88,7 @@ Partial Public Class SharePointBrowserForm
     Private Sub UpdatePagingControls()
         Try
             'Calculate the No of Pages.
-            _currentSearchPage = CInt(_currentSearchPage + _searchItemCount \ 100)
+            _currentSearchPage = CInt(_currentSearchPage + (_searchItemCount - 1) \ 100)
 
             ' The shared _isSearchRequested flag picks which panel's pager is updated.
             ' ToolbarHelpButton needs more than 100 results, a non-empty list and a current page
@@ -467,6 +467,7 @@ Partial Public Class SharePointBrowserForm
     Private Sub ShowResultMessage()
         If (Not String.IsNullOrEmpty(_errorMessage)) Then
             System.Windows.Forms.MessageBox.Show(_errorMessage, LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            _errorMessage = String.Empty
         ElseIf _searchItemCount = 0 Then
             System.Windows.Forms.MessageBox.Show(Strings2.NoItemsFoundMessage(), LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
