@@ -107,7 +107,7 @@ Namespace MetadataViewer
         Private Sub RunDestinationSearch(ByVal sender As Object, ByVal e As EventArgs) Handles DestinationSearchButton.Click
             CountLabel.Text = ""
             _isSearchRequested = False
-            _destinationSearchEnabled = False
+            _isDestinationSearchMode = False
             ResetLowerPanel()
             _destinationSearchKeyword = CStr(IIf((NameTextBox.ForeColor = Color.Gray), "", NameTextBox.Text.Trim))
             _destinationSearchTitle = String.Empty
