@@ -189,9 +189,10 @@ Namespace MetadataViewer
         End Sub
 
         Private Sub BrowseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
-            Dim serverDialog As New ProfileManagerForm()
-            'ADMIN-775 : Create User Profile in SharePoint Online and ADFS
-            serverDialog.ShowDialog(Me)
+            Using serverDialog As New ProfileManagerForm()
+                'ADMIN-775 : Create User Profile in SharePoint Online and ADFS
+                serverDialog.ShowDialog(Me)
+            End Using
             ' Reloads so profiles added or removed in the manager appear. The selection returns to
             ' index 0, dropping the user's earlier pick.
             LoadServerProfile()
