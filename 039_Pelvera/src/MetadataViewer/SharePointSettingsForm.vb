@@ -86,6 +86,7 @@ Public Class SharePointSettingsForm
 
                 ' Each test replaces the shared ChannelFactory and oProxy, so afterwards they
                 ' point at whichever side was tested last.
+                If ChannelFactory IsNot Nothing Then ChannelFactory.Abort()
                 ChannelFactory = New System.ServiceModel.ChannelFactory(Of ISharePointAgent)(New System.ServiceModel.BasicHttpBinding(), New System.ServiceModel.EndpointAddress(agentUrl & ExportWizard.Strings2.GetAgentServicePath))
 
                 oProxy = ChannelFactory.CreateChannel
@@ -112,6 +113,7 @@ Public Class SharePointSettingsForm
 
                 Dim agentUrl As String = String.Format(ExportWizard.Strings2.GetAgentUrlFormat, TargetServerTextBox.Text, TargetPortTextBox.Text)
 
+                If ChannelFactory IsNot Nothing Then ChannelFactory.Abort()
                 ChannelFactory = New System.ServiceModel.ChannelFactory(Of ISharePointAgent)(New System.ServiceModel.BasicHttpBinding(), New System.ServiceModel.EndpointAddress(agentUrl & ExportWizard.Strings2.GetAgentServicePath))
 
                 oProxy = ChannelFactory.CreateChannel
@@ -143,6 +145,22 @@ Public Class SharePointSettingsForm
         End If
 
         If SourcePortTextBox.Text.Equals("") Then
+            MessageBox.Show(ExportWizard.Strings2.GetPortRequiredMessage)
+            Return False
+        End If
+
+        Return True
+
+    End Function
+
+    Private Function IsTargetInputValid() As Boolean
+
+        If TargetServerTextBox.Text.Equals("") Then
+            MessageBox.Show(ExportWizard.Strings2.GetServerRequiredMessage)
+            Return False
+        End If
+
+        If TargetPortTextBox.Text.Equals("") Then
             MessageBox.Show(ExportWizard.Strings2.GetPortRequiredMessage)
             Return False
         End If
@@ -194,7 +212,7 @@ Public Class SharePointSettingsForm
 
     Private Sub xplicaLinkLabel_ConnectTarget(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles TargetLink.LinkClicked
 
-        If IsInputValid() Then
+        If IsTargetInputValid() Then
 
             processStatusUpdater.RaiseStatus(Me, ExportWizard.Strings2.GetConnectTargetStatus, Nothing)
             processStatusUpdater.SetBusy(False)
@@ -209,6 +227,12 @@ Public Class SharePointSettingsForm
         SourcePortTextBox.Text = proxySettings.SourceAgentPort
         TargetServerTextBox.Text = proxySettings.TargetServerName
         TargetPortTextBox.Text = proxySettings.TargetAgentPort
+
+    End Sub
+
+    Private Sub SharePointSettingsForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+
+        If ChannelFactory IsNot Nothing Then ChannelFactory.Abort()
 
     End Sub
 
