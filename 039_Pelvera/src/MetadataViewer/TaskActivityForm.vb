@@ -75,11 +75,14 @@ Partial Public Class TaskActivityForm
         Set(ByVal value As AppHost.IActivityLogViewer)
             TaskActivityLogger = value
             ' The viewer must derive from ExportTaskBase or this cast throws.
-            CType(TaskActivityLogger, AppHost.ExportTaskBase).SetUpdator(processStatusUpdater)
+            CachedActivityFileHandler = CType(TaskActivityLogger, AppHost.ExportTaskBase)
+            CachedActivityFileHandler.SetUpdator(processStatusUpdater)
             If mWindowShown Then
+                LoadTaskExecutionDetails()
                 'Create and add the pages to container.
                 CreateAndAddPagesToPageContainer()
                 Me.Refresh()
+                LoadTaskActivityPage()
             End If
         End Set
     End Property
@@ -108,9 +111,9 @@ Partial Public Class TaskActivityForm
     '''Conatins the Form paint setting logic
     '''</summary>
     Protected Overrides Sub OnActivated(ByVal e As System.EventArgs)
+        MyBase.OnActivated(e)
         If Not mWindowShown Then
             mWindowShown = True
-            MyBase.OnActivated(e)
             'Refreshes the Form before load
             Me.Refresh()
             'Load the Task Details
