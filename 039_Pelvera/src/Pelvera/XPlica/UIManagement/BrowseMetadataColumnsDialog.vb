@@ -66,11 +66,10 @@ Public Class BrowseMetadataColumnsDialog
         GridView.LockWindowUpdate(Handle)
         btnView.Enabled = extractionComplete
         btnclear.Enabled = True
+        lvwColumnsList.Items.Clear()
         If extractionComplete Then
             ' Load columns 
-            lvwColumnsList.Items.Clear()
-            ' The list is cleared and refilled only on success. After a failed extraction the
-            ' columns of the previous table stay listed.
+            ' The list is refilled only on success. After a failed extraction it stays empty.
             For Each column As DataColumn In _metadataExtractor.ExtractedMetadataTable().Columns
                 lvwColumnsList.Items.Add(column.ColumnName)
             Next
@@ -111,9 +110,10 @@ Public Class BrowseMetadataColumnsDialog
                     processStatusUpdater.OnProcessStatusUpdate("Loading metadata table", 0)
                     For Each item As ListViewItem In lvwColumnsList.CheckedItems
                         ' Dictionary.Add throws on a key already present, for example two columns
-                        ' that trim to the same name. The catch only logs it, later items are
-                        ' skipped, and Finally still returns OK.
-                        _columnsList.Add(item.Text.Trim, "")
+                        ' that trim to the same name, so a name already present is not added again.
+                        If Not _columnsList.ContainsKey(item.Text.Trim) Then
+                            _columnsList.Add(item.Text.Trim, "")
+                        End If
                     Next
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("BrowseMetadataColumnsDialog", "ProcessStatusUpdater_start", ex.Message)
@@ -131,6 +131,7 @@ Public Class BrowseMetadataColumnsDialog
         Dim fileViewer As New Dialogs.DataFileViewerDialog(False)
         fileViewer.DataTable = _metadataExtractor.ExtractedMetadataTable()
         fileViewer.ShowDialog()
+        fileViewer.Dispose()
         Me.FindForm().Refresh()
     End Sub
 
@@ -212,10 +213,9 @@ Public Class BrowseMetadataColumnsDialog
         ' $$!!$$ Behavior : To check all the column names in the CheckBox are selected.
         If (lvwColumnsList.SelectedItems.Count > 0) Then
             Dim i As Integer
-            ' The result starts from the inverse of the box, so a box that is already ticked
-            ' always ends up unticked. With it unticked and 3 of 3 items checked the result is
-            ' True, and with 2 of 3 it is False.
-            Dim checkall As Boolean = Not (chkSelectAll.Checked)
+            ' The result starts from True, so it stays True only when every item is checked.
+            ' With 3 of 3 items checked the result is True, and with 2 of 3 it is False.
+            Dim checkall As Boolean = True
             For i = 0 To (lvwColumnsList.Items.Count - 1)
                 checkall = checkall And lvwColumnsList.CheckedItems.Contains(lvwColumnsList.Items(i))
             Next
