@@ -48,10 +48,15 @@ Public Class ActivityLogViewerDialog
     WriteOnly Property ActivityViewer() As ITaskActivityViewer
         Set(ByVal value As ITaskActivityViewer)
             Me._activityViewer = value
-            CType(_activityViewer, TaskActivityViewerBase).SetProcessStatusUpdater(processStatusUpdater)
+            _viewerBase = CType(_activityViewer, TaskActivityViewerBase)
+            _viewerBase.SetProcessStatusUpdater(processStatusUpdater)
+            Me.SaveButton.Visible = _viewerBase.CanSerialize
+            Me.OpenLogFolderButton.Visible = _viewerBase.CanOpenLogFolder
             If Me.isActivated Then
+                Me.LoadTaskActivity()
                 LoadTaskActivityPages()
                 Me.Refresh()
+                LoadSelectedTaskActivityPage()
             End If
         End Set
     End Property
@@ -230,14 +235,15 @@ Public Class ActivityLogViewerDialog
 #Region "Navigation"
 
     ''' <summary>
-    ''' The controller moves first, then the header is refreshed, every page is marked stale, and
-    ''' only the visible page is reloaded.
+    ''' The controller moves first, then the header is refreshed, every page is marked stale, the
+    ''' tab set is rebuilt for the task type, and only the visible page is reloaded.
     ''' </summary>
     Private Sub cmdNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdNext.Click
         _activityController.DoNext()
         Cursor.Current = Cursors.WaitCursor
         LoadTaskActivity()
         ReloadTaskActivityPages()
+        LoadTaskActivityPages()
         LoadSelectedTaskActivityPage()
         Cursor.Current = Cursors.Default
     End Sub
@@ -247,6 +253,7 @@ Public Class ActivityLogViewerDialog
         Cursor.Current = Cursors.WaitCursor
         LoadTaskActivity()
         ReloadTaskActivityPages()
+        LoadTaskActivityPages()
         LoadSelectedTaskActivityPage()
         Cursor.Current = Cursors.Default
     End Sub
@@ -287,7 +294,7 @@ Public Class ActivityLogViewerDialog
 
     ''' <summary>
     ''' activityViewer must derive from TaskActivityViewerBase. The Save and Open Log Folder buttons
-    ''' are shown or hidden once here, from the viewer's capabilities.
+    ''' are shown or hidden here, and again when ActivityViewer is set, from the viewer's capabilities.
     ''' </summary>
     Public Sub New(ByVal activityController As ITaskActivityController, ByVal activityViewer As ITaskActivityViewer)
         MyBase.New()
