@@ -12,8 +12,8 @@ Public Class AdminCenterURL
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        ' Only an empty field is rejected; whitespace-only text still passes.
-        If String.IsNullOrEmpty(URLTextBox.Text) Then
+        ' An empty or whitespace-only field is rejected.
+        If String.IsNullOrEmpty(URLTextBox.Text.Trim()) Then
             MessageBox.Show(Localization.AdminCenterURL, Localization.Caption, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             URLTextBox.Focus()
             ' OKButton sets DialogResult to OK on click; resetting it to None keeps the dialog
