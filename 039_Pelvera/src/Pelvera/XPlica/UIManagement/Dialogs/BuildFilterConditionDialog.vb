@@ -46,6 +46,7 @@ Public Class BuildFilterConditionDialog
     Dim _IsFolderQuery As Boolean = False
     Dim _camlQuery As String = String.Empty
     Dim _lastProperty As String = String.Empty
+    Dim _savedFieldNames As List(Of FieldNameCollection)
 #End Region
     Public Sub New()
         ' This call is required by the Windows Form Designer.
@@ -99,14 +100,10 @@ Public Class BuildFilterConditionDialog
         Try
             Dim valid As Boolean = True
             If _IsFolderQuery Then
-                ' The task's stored rules are cleared before validation. If validation fails, the
-                ' dialog stays open and the list stays empty until an OK succeeds.
-                _taskSettings.FolderMetadataRules.Clear()
                 ' The apply and migrate flags are set even when no row is filled in.
                 _taskSettings.FolderRuleSettings.ApplyMigrationCondition = True
                 _taskSettings.FolderRuleSettings.MigrateIfRuleSatisfied = True
             Else
-                _taskSettings.ItemMetadataRules.Clear()
                 _taskSettings.ItemRuleSettings.ApplyMigrationCondition = True
                 _taskSettings.ItemRuleSettings.MigrateIfRuleSatisfied = True
             End If
@@ -200,6 +197,8 @@ Public Class BuildFilterConditionDialog
                     End If
                 End If
                 If valid Then
+                    ' The task's stored rules are replaced only once the edit row is valid.
+                    Me.ClearStoredRules()
                     Dim rowIndex As Integer = 0
                     For Each item In Me.controlList
 
@@ -229,6 +228,8 @@ Public Class BuildFilterConditionDialog
                     ' to be reused after OK.
                     Me._fieldInfoList.Clear()
                 End If
+            Else
+                Me.ClearStoredRules()
             End If
             If valid Then
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -244,11 +245,27 @@ Public Class BuildFilterConditionDialog
     ''' </summary>
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me._fieldInfoList.Clear()
+        ' Field names added while the dialog was open are dropped again.
+        If Me._savedFieldNames IsNot Nothing Then
+            Me._taskSettings.FieldNameCollection.Clear()
+            Me._taskSettings.FieldNameCollection.AddRange(Me._savedFieldNames)
+        End If
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
+    ''' <summary>
+    ''' Empties the task's stored rule list for the current mode.
+    ''' </summary>
+    Private Sub ClearStoredRules()
+        If _IsFolderQuery Then
+            _taskSettings.FolderMetadataRules.Clear()
+        Else
+            _taskSettings.ItemMetadataRules.Clear()
+        End If
+    End Sub
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         Try
+            Me._savedFieldNames = New List(Of FieldNameCollection)(Me._taskSettings.FieldNameCollection)
             For Each item As FieldNameCollection In Me._taskSettings.FieldNameCollection
                 ' Fields from the task's collection have no internal name, so rules on them are
                 ' saved as sub rules. They are added before Load because Load reads field types
@@ -294,6 +311,10 @@ Public Class BuildFilterConditionDialog
 
                     ' Remove Actual
                     Dim index As Object = Me.ControlPanel.Controls.IndexOf(cmd)
+                    Dim removedControls As New List(Of Control)
+                    For offset As Integer = 0 To 8
+                        removedControls.Add(Me.ControlPanel.Controls(index - offset))
+                    Next
                     Me.ControlPanel.Controls.RemoveAt(index)
                     Me.ControlPanel.Controls.RemoveAt(index - 1)
                     Me.ControlPanel.Controls.RemoveAt(index - 2)
@@ -303,6 +324,9 @@ Public Class BuildFilterConditionDialog
                     Me.ControlPanel.Controls.RemoveAt(index - 6)
                     Me.ControlPanel.Controls.RemoveAt(index - 7)
                     Me.ControlPanel.Controls.RemoveAt(index - 8)
+                    For Each removedControl In removedControls
+                        removedControl.Dispose()
+                    Next
                     ' Renumbers the rows that moved up. For example, with rows 1, 2 and 3,
                     ' removing row 2 leaves old row 3 at list position 1, which becomes Count 2
                     ' with names ending in 2.
@@ -399,7 +423,7 @@ Public Class BuildFilterConditionDialog
                         End If
                     End If
                 Else
-                    If tempRuleInfo.PropertyValue.Text.Equals(XPString.Created) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.Modified) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.DateTime) Then
+                    If tempRuleInfo.PropertyValue.Text.Equals(XPString.Created) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.Modified) OrElse tempRuleInfo.FieldType.Text.Equals(XPString.DateTime) Then
                         tempRuleInfo.ConstantValue.Visible = False
                         tempRuleInfo.DatePicker.Visible = True
                         tempRuleInfo.ModifiedDateValue.Visible = False
@@ -640,7 +664,7 @@ Public Class BuildFilterConditionDialog
                         End If
                     End If
                 Else
-                    If tempRuleInfo.PropertyValue.Text.Equals(XPString.Created) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.Modified) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.DateTime) Then
+                    If tempRuleInfo.PropertyValue.Text.Equals(XPString.Created) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.Modified) OrElse tempRuleInfo.FieldType.Text.Equals(XPString.DateTime) Then
                         tempRuleInfo.ConstantValue.Visible = False
                         tempRuleInfo.DatePicker.Visible = True
                         tempRuleInfo.ModifiedDateValue.Visible = False
@@ -663,7 +687,7 @@ Public Class BuildFilterConditionDialog
                     tempRuleInfo.OperatorValue.Items.Remove(XPString.BetweenDate)
                 End If
 
-                If tempRuleInfo.FieldType.Text.Equals(XPString.Number) OrElse Me.cboProperty.Text.Equals(XPString.HasVersion) OrElse Me.cboProperty.Text.Equals(XPString.HasAttachment) OrElse tempRuleInfo.FieldType.Text.Equals(XPString.DateTime) OrElse tempRuleInfo.FieldType.Text.Equals(XPString.Currency) Then
+                If tempRuleInfo.FieldType.Text.Equals(XPString.Number) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.HasVersion) OrElse tempRuleInfo.PropertyValue.Text.Equals(XPString.HasAttachment) OrElse tempRuleInfo.FieldType.Text.Equals(XPString.DateTime) OrElse tempRuleInfo.FieldType.Text.Equals(XPString.Currency) Then
                     tempRuleInfo.OperatorValue.Items.Remove(XPString.BeginsWith)
                     tempRuleInfo.OperatorValue.Items.Remove(XPString.Contains)
                 Else
@@ -711,6 +735,12 @@ Public Class BuildFilterConditionDialog
             If fileFieldIndex IsNot Nothing Then
 
                 Me.cbFieldType.Text = fileFieldIndex.FieldType
+                ' A name typed on the way to a known field is not kept as a field of its own.
+                If Not String.IsNullOrEmpty(Me._lastProperty) AndAlso Not Me._lastProperty.Equals(Me.cboProperty.Text, StringComparison.InvariantCultureIgnoreCase) Then
+                    Me._fieldInfoList.RemoveAll(Function(c) c.FieldName.Equals(Me._lastProperty, StringComparison.InvariantCultureIgnoreCase))
+                    Me._taskSettings.FieldNameCollection.RemoveAll(Function(z) z.DisplayName.Equals(Me._lastProperty, StringComparison.InvariantCultureIgnoreCase))
+                    Me._lastProperty = String.Empty
+                End If
 
             Else
                 ' First keystroke of an unknown property name: register it as a new user-defined
@@ -1110,9 +1140,9 @@ Public Class BuildFilterConditionDialog
                 ElseIf ruleList(0).BooleanValue.Visible Then
                     rootWhereValueElement.InnerText = ruleList(0).BooleanValue.Text
                 End If
-                Dim viewRootElementName As String = GetOperator(ruleList(0).OperatorValue.Text, ruleList(0).ConstantValue.Text)
+                Dim viewRootElementName As String = GetOperator(ruleList(0).OperatorValue.Text, If(ruleList(0).ConstantValue.Visible, ruleList(0).ConstantValue.Text, rootWhereValueElement.InnerText))
 
-                Dim viewRootElement As Xml.XmlElement = queryDocument.CreateElement(GetOperator(ruleList(0).OperatorValue.Text, ruleList(0).ConstantValue.Text))
+                Dim viewRootElement As Xml.XmlElement = queryDocument.CreateElement(viewRootElementName)
                 viewRootElement.AppendChild(rootWhereFieldRefElement)
                 ' CAML null checks take only a FieldRef, so the Value element is left out for
                 ' them.
@@ -1150,7 +1180,7 @@ Public Class BuildFilterConditionDialog
                     ElseIf ruleList(index).BooleanValue.Visible Then
                         rootWhereValueElement.InnerText = ruleList(index).BooleanValue.Text
                     End If
-                    Dim viewRootElementName As String = GetOperator(ruleList(index).OperatorValue.Text, ruleList(index).ConstantValue.Text)
+                    Dim viewRootElementName As String = GetOperator(ruleList(index).OperatorValue.Text, If(ruleList(index).ConstantValue.Visible, ruleList(index).ConstantValue.Text, rootWhereValueElement.InnerText))
                     viewRootElement = queryDocument.CreateElement(viewRootElementName)
                     viewRootElement.AppendChild(rootWhereFieldRefElement)
                     If Not (viewRootElementName.Equals(XPString.CamlIsNull) Or viewRootElementName.Equals(XPString.CamlIsNotNull)) Then
@@ -1204,8 +1234,8 @@ Public Class BuildFilterConditionDialog
                 Case XPString.LessThan
                     operatorName = XPString.Lt
                 Case XPString.Equals
-                    ' An Equals or NotEqual with an empty value becomes a null check. Only the
-                    ' text-box value decides this, whichever input the row shows.
+                    ' An Equals or NotEqual with an empty value becomes a null check. The value
+                    ' comes from the input the row shows.
                     If String.IsNullOrEmpty(metadata) Then
                         operatorName = XPString.CamlIsNull
                     Else
@@ -1592,7 +1622,11 @@ Public Class BuildFilterConditionDialog
             ' Everything gathered above is discarded here together with the panel controls, so no
             ' row survives a clear.
             Me.controlList.Clear()
+            Dim removedControls As New List(Of Control)(Me.ControlPanel.Controls.Cast(Of Control)())
             Me.ControlPanel.Controls.Clear()
+            For Each removedControl In removedControls
+                removedControl.Dispose()
+            Next
             counter = 0
             Me.AddRow()
         Catch ex As Exception
