@@ -130,6 +130,8 @@ Public Class CheckWebServiceExistenceDialog
                 ' Built again on each run so it uses the credentials set by the latest Verify
                 ' click.
                 _requestManager = New CollectionModel.NodeFilter(Me._credentials, ActivityLogExport.RemotingRequestBuilder.BuildRequestName(), Policy, ForCreateWebApp, Me.FindForm())
+                _hasXPlicaServices = False
+                _isMigratorAgentRunning = False
                 _destinationWeb = _requestManager.ValidateWebApplication(_webURL, "", Nothing)
                 If Not (_destinationWeb Is Nothing) Then
                     Try
@@ -164,6 +166,10 @@ Public Class CheckWebServiceExistenceDialog
                         _isMigratorAgentRunning = False
                     Catch e2 As Exception
                         _isMigratorAgentRunning = False
+                    Finally
+                        If httpFactory IsNot Nothing Then
+                            httpFactory.Abort()
+                        End If
                     End Try
                 End If
             Catch webEx As __n9571a7e38acef1757c493517.ProcessException
