@@ -220,9 +220,9 @@ Public Class DataFileViewerDialog
                                 Dim i As Integer = 0
                                 Dim folder As RemoteObjects.RemoteFolder = CType(rObject, RemoteObjects.RemoteFolder)
                                 folder.CountItems(folder, i)
-                                _totalItems = Convert.ToDouble(i)
+                                _totalItems += Convert.ToDouble(i)
                             Case RemoteObjectType.listItem, RemoteObjectType.Library
-                                _totalItems = 1
+                                _totalItems += 1
                             Case Else
                         End Select
                     End If
@@ -323,10 +323,10 @@ Public Class DataFileViewerDialog
                 End If
 
                 Dim contentDataRow As DataRow = Me._dataTable.Rows(rowCounter - 1)
-                Dim tmp(_columnCount - 1) As Object
+                Dim tmp(Me.MetadataDataGridView.ColumnCount - 1) As Object
 
-                For columnCount = 0 To _columnCount - 1
-                    tmp(columnCount) = contentDataRow(columnCount)
+                For columnCount = 0 To Me.MetadataDataGridView.ColumnCount - 1
+                    tmp(columnCount) = contentDataRow(Me.MetadataDataGridView.Columns(columnCount).Name)
                 Next
 
                 Me.AddRow(Me.MetadataDataGridView, tmp)
@@ -478,6 +478,7 @@ Public Class DataFileViewerDialog
             Me.Refresh()
             processStatusUpdater.StartProcess(Me, Messages.ComputeSizeProcess, Nothing)
         End If
+        credentialsDialog.Dispose()
     End Sub
 
 #End Region
