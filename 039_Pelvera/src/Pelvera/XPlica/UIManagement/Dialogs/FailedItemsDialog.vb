@@ -96,36 +96,40 @@ Friend Class FailedItemsDialog
                     sbConstring = New StringBuilder(FileInfoFetcher.GenerateConnectionString(_activityErrorsPath, cmdString))
 
                     cnErrors = New OleDbConnection(sbConstring.ToString())
-                    cnErrors.Open()
-                    errorReadQuery = DialogState.ErrorReadQuery
-                    Dim cmdErrors As OleDbCommand = New OleDbCommand(errorReadQuery, cnErrors)
-                    drErrors = cmdErrors.ExecuteReader()
+                    Try
+                        cnErrors.Open()
+                        errorReadQuery = DialogState.ErrorReadQuery
+                        Dim cmdErrors As OleDbCommand = New OleDbCommand(errorReadQuery, cnErrors)
+                        drErrors = cmdErrors.ExecuteReader()
 
-                    ' A row that fails to copy is logged and skipped, so the remaining rows still
-                    ' load.
-                    While (drErrors.Read())
-                        Try
-                            Dim drActivityErrors As DataRow = dtActivityErrors.NewRow()
+                        ' A row that fails to copy is logged and skipped, so the remaining rows still
+                        ' load.
+                        While (drErrors.Read())
+                            Try
+                                Dim drActivityErrors As DataRow = dtActivityErrors.NewRow()
 
-                            drActivityErrors(DialogState.SourceIndex) = drErrors("SourceIndex")
-                            drActivityErrors(DialogState.Source) = drErrors("Source")
-                            drActivityErrors(DialogState.Destination) = drErrors("Destination")
-                            drActivityErrors(DialogState.Version) = drErrors(DialogState.Version)
-                            drActivityErrors(DialogState.Remarks) = drErrors(DialogState.Remarks)
-                            drActivityErrors(DialogState.Status) = drErrors(DialogState.Status)
+                                drActivityErrors(DialogState.SourceIndex) = drErrors("SourceIndex")
+                                drActivityErrors(DialogState.Source) = drErrors("Source")
+                                drActivityErrors(DialogState.Destination) = drErrors("Destination")
+                                drActivityErrors(DialogState.Version) = drErrors(DialogState.Version)
+                                drActivityErrors(DialogState.Remarks) = drErrors(DialogState.Remarks)
+                                drActivityErrors(DialogState.Status) = drErrors(DialogState.Status)
 
-                            dtActivityErrors.Rows.Add(drActivityErrors)
-                        Catch ex As Exception
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog("FailedItemsDialog", DialogState.SearchData, DialogState.Error, ex.Message)
-                        End Try
-                    End While
+                                dtActivityErrors.Rows.Add(drActivityErrors)
+                            Catch ex As Exception
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("FailedItemsDialog", DialogState.SearchData, DialogState.Error, ex.Message)
+                            End Try
+                        End While
 
-                    If Not drErrors Is Nothing Then
-                        If drErrors.IsClosed = False Then
-                            drErrors.Close()
+                        If Not drErrors Is Nothing Then
+                            If drErrors.IsClosed = False Then
+                                drErrors.Close()
+                            End If
+                            drErrors = Nothing
                         End If
-                        drErrors = Nothing
-                    End If
+                    Finally
+                        cnErrors.Dispose()
+                    End Try
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("FailedItemsDialog", DialogState.SearchData, DialogState.Error, ex.Message)
