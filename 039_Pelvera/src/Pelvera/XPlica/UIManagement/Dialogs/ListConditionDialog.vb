@@ -90,13 +90,6 @@ Public Class ListConditionDialog
     ''' <remarks></remarks>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
-        ''Remove previous values from Classification Metadata Rules
-        _taskSettings.ListMetadataRules.Clear()
-
-        ' Both flags are set on every OK, even when no condition is entered.
-        _taskSettings.ListRuleSettings.ApplyMigrationCondition = True
-        _taskSettings.ListRuleSettings.MigrateIfRuleSatisfied = True
-
         ''To Track the entry condition with out values
         Dim IsUnAssigned As Boolean = True
 
@@ -133,6 +126,12 @@ Public Class ListConditionDialog
             End If
 
             If IsUnAssigned Then
+                ''Remove previous values from Classification Metadata Rules
+                _taskSettings.ListMetadataRules.Clear()
+
+                ' Both flags are set whenever OK passes the checks, even when no condition is entered.
+                _taskSettings.ListRuleSettings.ApplyMigrationCondition = True
+                _taskSettings.ListRuleSettings.MigrateIfRuleSatisfied = True
 
                 ''The existing control values will be empty 
                 If controlList.Count > 0 Then
@@ -204,6 +203,10 @@ Public Class ListConditionDialog
 
             End If
 
+        Else
+            _taskSettings.ListMetadataRules.Clear()
+            _taskSettings.ListRuleSettings.ApplyMigrationCondition = True
+            _taskSettings.ListRuleSettings.MigrateIfRuleSatisfied = True
         End If
 
 
@@ -354,7 +357,7 @@ Public Class ListConditionDialog
         cboConnector.Name = ResourceConstants.ListConnectorText & counter
         txtValue.Name = ResourceConstants.QueryCamlElementValue & counter
         btnUpdater.Name = ResourceConstants.ListUpdartorText & counter
-        cboConnector.Name = ResourceConstants.ListPropertyValueText & counter
+        cboListType.Name = ResourceConstants.ListPropertyValueText & counter
 
         ''To Add Event to Combo Box
         AddHandler cboProperty.SelectedIndexChanged, AddressOf OnSelectionChanged
@@ -795,7 +798,7 @@ Public Class ListConditionDialog
                 'Attach Child Node with Parent Element
                 connectorXmlElement.AppendChild(iterXmlElement)
 
-                If (Not rules(0).OperatorValue.Text.Equals(ResourceConstants.ListConditionIsNotNullOperatorText)) Or (Not rules(0).OperatorValue.Text.Equals(ResourceConstants.ListConditionIsNullOperatorText)) Then
+                If (Not rules(0).OperatorValue.Text.Equals(ResourceConstants.ListConditionIsNotNullOperatorText)) And (Not rules(0).OperatorValue.Text.Equals(ResourceConstants.ListConditionIsNullOperatorText)) Then
                     'Attach Child Node with Parent Element
                     connectorXmlElement.AppendChild(innerXmlElement)
                 End If
@@ -896,9 +899,9 @@ Public Class ListConditionDialog
                 Case ResourceConstants.ListConditionGreaterThanOperatorText
                     operatorName = QueryConstants.GreaterOperator
                 Case ResourceConstants.ListConditionLessEqualOperatorText
-                    operatorName = QueryConstants.LessOperator
-                Case ResourceConstants.ListConditionLessThanOperatorText
                     operatorName = QueryConstants.LessEqualOperator
+                Case ResourceConstants.ListConditionLessThanOperatorText
+                    operatorName = QueryConstants.LessOperator
                 Case ResourceConstants.ListConditionEqualsOperatorText
                     operatorName = QueryConstants.EqualOperator
                 Case ResourceConstants.ListConditionNotEqualsOperatorText
@@ -1356,6 +1359,9 @@ Public Class ListConditionDialog
         ' All rows, committed or open, are discarded and one empty row is added. The task rules
         ' stay untouched until OK.
         controlList.Clear()
+        For controlIndex As Integer = ControlPanel.Controls.Count - 1 To 0 Step -1
+            ControlPanel.Controls(controlIndex).Dispose()
+        Next
         ControlPanel.Controls.Clear()
         AddRow()
     End Sub
