@@ -53,10 +53,6 @@ Public Class ListFilterConditionDialog
 #Region "Button Click"
     '       On OK button click
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Rules are rebuilt from the rows on every OK, so nothing from an earlier save is kept.
-        _taskSettings.ListMetadataRules.Clear()
-        _taskSettings.ListRuleSettings.ApplyMigrationCondition = True
-        _taskSettings.ListRuleSettings.MigrateIfRuleSatisfied = True
         Dim flgValidate = True
         Dim controlInfo As ListFilterInfo
         ' The pending row is checked only when a property is chosen. An empty pending row is
@@ -90,6 +86,11 @@ Public Class ListFilterConditionDialog
             End If
 
             If flgValidate Then
+                ' Rules are rebuilt from the rows on every accepted OK, so nothing from an earlier
+                ' save is kept.
+                _taskSettings.ListMetadataRules.Clear()
+                _taskSettings.ListRuleSettings.ApplyMigrationCondition = True
+                _taskSettings.ListRuleSettings.MigrateIfRuleSatisfied = True
                 If controlList.Count > 0 Then
                     ' The panel holds six controls per row in a fixed order: property, operator,
                     ' value, list type, connector, button. Committed rows come first and the
@@ -144,6 +145,10 @@ Public Class ListFilterConditionDialog
                 End If
             End If
 
+        Else
+            _taskSettings.ListMetadataRules.Clear()
+            _taskSettings.ListRuleSettings.ApplyMigrationCondition = True
+            _taskSettings.ListRuleSettings.MigrateIfRuleSatisfied = True
         End If
         ' OK_Button has no DialogResult set in the designer, so a failed check leaves the dialog
         ' open.
@@ -169,7 +174,7 @@ Public Class ListFilterConditionDialog
         ' are logged and the base OnLoad still runs. Rows are built before MyBase.OnLoad, so Load
         ' handlers see them.
         Try
-            If _taskSettings.ListMetadataRules.Count > 0 Then
+            If _taskSettings.ListMetadataRules.Count > 0 AndAlso _taskSettings.IsBasicFilter Then
                 Load(_taskSettings.ListMetadataRules)
             Else
                 AddRow()
@@ -272,7 +277,7 @@ Public Class ListFilterConditionDialog
         cboConnector.Name = Constants.cboConnectorName + counter.ToString()
         txtValue.Name = Constants.valueNode + counter.ToString()
         btnUpdater.Name = Constants.btnUpdaterName + counter.ToString()
-        cboConnector.Name = Constants.cboListTypeName + counter.ToString()
+        cboListType.Name = Constants.cboListTypeName + counter.ToString()
         AddHandler cboProperty.SelectedIndexChanged, AddressOf OnSelectionChanged
         AddHandler cboOperator.SelectedIndexChanged, AddressOf OnChanged
         AddHandler btnUpdater.Click, AddressOf OnButtonClick
