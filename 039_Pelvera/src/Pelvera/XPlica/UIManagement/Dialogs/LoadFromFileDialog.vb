@@ -8,6 +8,7 @@ Public Class LoadFromFileDialog
     Dim processcount As Integer
     Dim percentcomplete As Integer
     Private _extractedList As List(Of String) = New List(Of String)
+    Private _loadFailed As Boolean = False
  
     Public Sub New(Optional ByVal loadUsers As Boolean = False, Optional ByVal loadPermissions As Boolean = False)
 
@@ -40,9 +41,21 @@ Public Class LoadFromFileDialog
             Else
                 Dim sheetname As String = ""
                 If SheetNamePanel.Enabled Then
+                    If cboSheetName.SelectedItem Is Nothing Then
+                        Me.DialogResult = System.Windows.Forms.DialogResult.None
+                        MessageBox.Show("Please select a sheet to load metadata values.", "Import from file...", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Exit Sub
+                    End If
                     sheetname = cboSheetName.SelectedItem.ToString
                 End If
+                Dim startCount As Integer = _extractedList.Count
+                _loadFailed = False
                 Me.ShowProcessStatusDialog(New Object() {txtFileName.Text, sheetname}, "")
+                If _loadFailed Then
+                    _extractedList.RemoveRange(startCount, _extractedList.Count - startCount)
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                    MessageBox.Show("The metadata values could not be read from the selected file.", "Import from file...", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -86,10 +99,12 @@ Public Class LoadFromFileDialog
                     Next
                 End If
             Catch ex As Exception
+                _loadFailed = True
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("processStatusUpdater_ProcessStart", "LoadFromExcelInExtractMetadata", ex.Message)
             End Try
 
         Catch ex As Exception
+            _loadFailed = True
             ErrorLog.ActiveErrorLogWriter.WriteToLog("processStatusUpdater_ProcessStart", "LoadFromExcelInExtractMetadata", ex.Message)
         End Try
 
