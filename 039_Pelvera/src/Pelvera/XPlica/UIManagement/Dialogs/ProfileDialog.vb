@@ -55,8 +55,10 @@ Public Class ProfileDialog
                                     MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             Catch ex As Exception
-                ' The exception is only logged, and the user is shown no message.
+                ' The exception is logged and the user is shown its message.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("ProfileDialog", "cmdOK_Click", ex.Message)
+                MessageBox.Show("Profile was not created : " + ex.Message, "Error", _
+                                MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End If
@@ -68,7 +70,7 @@ Public Class ProfileDialog
            txtUserName.Text.Trim.StartsWith("\") OrElse _
            txtUserName.Text.Trim.EndsWith("\") OrElse _
            txtUserName.Text.Trim.EndsWith("/") OrElse _
-           txtUserName.Text.StartsWith("/") Then
+           txtUserName.Text.Trim.StartsWith("/") Then
             MessageBox.Show("Please enter valid user name", "Validation Error", _
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             If txtUserName.CanFocus Then txtUserName.Focus()
