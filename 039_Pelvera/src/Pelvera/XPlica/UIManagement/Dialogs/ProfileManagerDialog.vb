@@ -55,6 +55,7 @@ Public Class ProfileManagerDialog
             ProfileList.Items.AddRange(ProfileManagerBase.GetProfiles(False))
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("ProfileManagerDialog", "Loading profiles", ex.Message)
+            System.Windows.Forms.MessageBox.Show("Could not load profiles. " & ex.Message, "Profile Manager", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             ' This is in Finally so that an exception from GetProfiles cannot leave the list
             ' locked against redraw.
@@ -128,7 +129,7 @@ Public Class ProfileManagerDialog
     End Sub
 
     Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
-        Dim objProfileDialog As New ProfileDialog()
+        Using objProfileDialog As New ProfileDialog()
         If objProfileDialog.ShowDialog(Me) = DialogResult.OK Then
             Dim isSuccess As Boolean = True
             Try
@@ -145,6 +146,7 @@ Public Class ProfileManagerDialog
             End If
             Invalidate()
         End If
+        End Using
     End Sub
 
     Private Sub RemoveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveButton.Click
