@@ -26,7 +26,7 @@ Public Class TaskDetails
         Try
             If e.Url.AbsolutePath = UIMessages.ExportList OrElse e.Url.AbsolutePath = UIMessages.ExportListFile Then
                 e.Cancel = True
-                Dim dataFileViewer As New DataFileViewerDialog()
+                Using dataFileViewer As New DataFileViewerDialog()
                 ' Settings are reloaded from the tasks folder on every click, so the viewer shows
                 ' what is saved on disk.
                 tOpt = CreateInstance(_taskName, _taskType, TaskManagerBase.TasksFolderPath)
@@ -36,9 +36,10 @@ Public Class TaskDetails
                 dataFileViewer.PrepareRowCountByItself = True
                 dataFileViewer.ExportItemsMode = True
                 dataFileViewer.ShowDialog(Me)
+                End Using
             ElseIf e.Url.AbsolutePath = UIMessages.LookupTableAutonumberedValues OrElse e.Url.AbsolutePath = UIMessages.LookupTableAutonumberedValuesFile Then
                 e.Cancel = True
-                Dim dataFileViewer As New DataFileViewerDialog()
+                Using dataFileViewer As New DataFileViewerDialog()
                 tOpt = CreateInstance(_taskName, _taskType, TaskManagerBase.TasksFolderPath)
                 tOpt.Paginate = True
                 ' The lookup reader is pointed at the metadata file and sheet only when that file
@@ -53,10 +54,11 @@ Public Class TaskDetails
                 Else
                     MessageBox.Show(String.Format(UIMessages.ExportDataFileNotFound, tOpt.Lookup.MetadataFile), UIMessages.AddFields, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
+                End Using
 
             ElseIf e.Url.AbsolutePath = UIMessages.Batch OrElse e.Url.AbsolutePath = UIMessages.BatchFile Then
                 e.Cancel = True
-                Dim dataFileViewer As New DataFileViewerDialog()
+                Using dataFileViewer As New DataFileViewerDialog()
                 tOpt = CreateInstance(_taskName, _taskType, TaskManagerBase.TasksFolderPath)
                 tOpt.Paginate = True
                 ' Only non-Copy tasks point the export item reader at the batch file. Copy tasks
@@ -78,6 +80,7 @@ Public Class TaskDetails
                 Else
                     MessageBox.Show(String.Format(UIMessages.ExportDataFileNotFound, tOpt.BatchOptions.BatchFileName), UIMessages.Batch, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
+                End Using
             ElseIf e.Url.AbsolutePath = UIMessages.ComputerFilesSource OrElse e.Url.AbsolutePath = UIMessages.ComputerFilesSourceFile Then
             ElseIf e.Url.AbsolutePath = UIMessages.Websso OrElse e.Url.AbsolutePath = UIMessages.WebssoFile Then
                 e.Cancel = True
