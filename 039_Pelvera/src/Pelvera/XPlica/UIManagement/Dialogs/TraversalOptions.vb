@@ -214,7 +214,8 @@ Public Class TraversalOptions
         End If
 
         ' _existingOption is written only while merging; with Replace chosen it keeps whatever the
-        ' caller set. _createNewversion is only ever set to True here, never cleared.
+        ' caller set. _createNewversion is True only when merging with a new version chosen.
+        _createNewversion = False
         If chkMerge.Checked Then
             If SkipRadioButton.Checked Then
                 _existingOption = XPExportToFile.Traversal.skip
