@@ -88,13 +88,14 @@ Public Class ExclusionList
                 _settings.ExcludeManager.ExcludeFeatures.Clear()
                 '' add new ones
                 For Each ID As String In FeatureList.Lines
+                    If ID.Trim().Length = 0 Then Continue For
                     Try
                         ' The Guid is built only as a test. A line that parses is stored as an ID,
                         ' and anything else throws and is stored as a name in the catch.
                         Dim tmp As New Guid(ID.Trim())
                         'for SharePoint 2007 or later
                         If (Not _settings.ExcludeManager.ContainsKey(ID.Trim())) Then
-                            _settings.ExcludeManager.Add("", ID)
+                            _settings.ExcludeManager.Add("", ID.Trim())
                         End If
                     Catch ex As Exception
                         'for SharePoint 2003
@@ -114,8 +115,8 @@ Public Class ExclusionList
                     For Each item As String In FeatureList.Lines
                         ' Duplicates are checked against the trimmed line. For example, "Title",
                         ' "Title" and a trailing empty line store only "Title".
-                        If Not _settings.Metadata.Columns.Contains(item.Trim()) AndAlso Not String.IsNullOrEmpty(item) Then
-                            _settings.Metadata.Columns.Add(item)
+                        If Not _settings.Metadata.Columns.Contains(item.Trim()) AndAlso Not String.IsNullOrEmpty(item.Trim()) Then
+                            _settings.Metadata.Columns.Add(item.Trim())
                         End If
 
                     Next item
@@ -128,8 +129,8 @@ Public Class ExclusionList
                 If (FeatureList.Lines.Length > 0) Then
                     _settings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.SELECTED
                     For Each item As String In FeatureList.Lines
-                        If Not _settings.Metadata.Views.Contains(item.Trim()) AndAlso Not String.IsNullOrEmpty(item) Then
-                            _settings.Metadata.Views.Add(item)
+                        If Not _settings.Metadata.Views.Contains(item.Trim()) AndAlso Not String.IsNullOrEmpty(item.Trim()) Then
+                            _settings.Metadata.Views.Add(item.Trim())
                         End If
 
                     Next item
