@@ -151,6 +151,7 @@ Public Class MetadataColumnsDialog
         dfpd.DataFilePageReader = _taskSettings.Lookup
 
         dfpd.ShowDialog()
+        dfpd.Dispose()
         Me.FindForm.Refresh()
     End Sub
 
