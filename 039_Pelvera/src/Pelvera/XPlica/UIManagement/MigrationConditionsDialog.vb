@@ -736,7 +736,7 @@ Public Class MigrationConditionsDialog
                 Else
                     ' Only ValueText is read, since FieldCombo_SelectionChangeCommitted shows
                     ' ValueText for integer fields.
-                    If Double.TryParse(ValueText.Text, iValue) = False Then
+                    If Integer.TryParse(ValueText.Text, iValue) = False Then
                         MessageBox.Show(ResString.idsSpecifyIntegerValue, Text, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                         If ValueText.CanFocus Then ValueText.Focus()
                         isValid = False
@@ -1318,17 +1318,17 @@ Public Class MigrationConditionsDialog
                 ValueText.Visible = False
                 ValueDate.Visible = False
             ElseIf String.Equals(FieldCombo.Text.Trim, ResString.idsMajorVersionText, StringComparison.InvariantCultureIgnoreCase) Then
-                ValueCombo.Visible = True
+                ValueCombo.Visible = False
                 ValueDate.Visible = False
-                ValueText.Visible = False
-                ' ValueCombo is not refilled here and shows whatever the last loader put in it.
-                ' Setting SelectedIndex to 0 throws when it is empty, and the error is logged.
-                ValueCombo.SelectedIndex = 0
+                ValueText.Visible = True
+                ' ValueCombo is not refilled here, so the version value is typed in ValueText.
+                ' SelectedIndex is set only when ValueCombo has items.
+                If ValueCombo.Items.Count > 0 Then ValueCombo.SelectedIndex = 0
             ElseIf String.Equals(FieldCombo.Text.Trim, ResString.idsMinorVersionText, StringComparison.InvariantCultureIgnoreCase) Then
-                ValueCombo.Visible = True
+                ValueCombo.Visible = False
                 ValueDate.Visible = False
-                ValueText.Visible = False
-                ValueCombo.SelectedIndex = 0
+                ValueText.Visible = True
+                If ValueCombo.Items.Count > 0 Then ValueCombo.SelectedIndex = 0
 
             Else
                 Dim item As FieldInfo
@@ -1449,6 +1449,8 @@ Public Class MigrationConditionsDialog
             ' FieldNameCollection. The current field selection is lost.
             Me.LoadFields(Me._taskSettings)
         End If
+
+        frm.Dispose()
 
     End Sub
 
