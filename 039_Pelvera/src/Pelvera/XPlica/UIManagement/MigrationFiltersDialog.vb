@@ -280,7 +280,7 @@ Public Class MigrationFiltersDialog
                     FieldCombo.Items.Add(New FieldInfo(ColumnNames.WEB_ID, StandardFields.SYSTEM, ColumnNames.WEB_ID, FieldTypes.MULTIVALUELOOKUP, FieldComeFrom.SharePointSystemFields))
 
                 Else
-                    FieldCombo.Items.Add(New FieldInfo(ColumnNames.ID, StandardFields.SYSTEM, ColumnNames.ID, FieldTypes.DATETIME, FieldComeFrom.SharePointSystemFields))
+                    FieldCombo.Items.Add(New FieldInfo(ColumnNames.ID, StandardFields.SYSTEM, ColumnNames.ID, FieldTypes.NUMBER, FieldComeFrom.SharePointSystemFields))
                     FieldCombo.Items.Add(New FieldInfo(ColumnNames.CREATED, StandardFields.SYSTEM, ColumnNames.CREATED, FieldTypes.DATETIME, FieldComeFrom.SharePointSystemFields))
                     FieldCombo.Items.Add(New FieldInfo(ColumnNames.CREATED_BY, StandardFields.SYSTEM, ColumnNames.CREATED_BY, FieldTypes.MULTIVALUELOOKUP, FieldComeFrom.SharePointSystemFields))
                     FieldCombo.Items.Add(New FieldInfo(ColumnNames.MODIFIED_BY, StandardFields.SYSTEM, ColumnNames.MODIFIED_BY, FieldTypes.MULTIVALUELOOKUP, FieldComeFrom.SharePointSystemFields))
@@ -652,7 +652,7 @@ Public Class MigrationFiltersDialog
     ''' </summary>
     Private Function ValidateControls()
         Dim selectedField As FieldInfo = Nothing
-        Dim value As Integer = 0
+        Dim value As Double = 0
         Dim isValid As Boolean = False
         Try
             If (FieldCombo.SelectedItem IsNot Nothing) Then
@@ -1319,11 +1319,12 @@ Public Class MigrationFiltersDialog
     ''' rebuilds _defaultFields. Rows already in the rule list are kept.
     ''' </summary>
     Private Sub AddFieldsButton_Click(sender As Object, e As EventArgs) Handles AddFieldsButton.Click
-        Dim addFieldDlg As New AddFieldsDialog(_settings)
-        addFieldDlg.DefaultColumns = _defaultFields
-        If addFieldDlg.ShowDialog() = DialogResult.OK Then
-            LoadFields(_taskSettings, _settings)
-        End If
+        Using addFieldDlg As New AddFieldsDialog(_settings)
+            addFieldDlg.DefaultColumns = _defaultFields
+            If addFieldDlg.ShowDialog() = DialogResult.OK Then
+                LoadFields(_taskSettings, _settings)
+            End If
+        End Using
     End Sub
 
     Private Sub ImportRadioButton_CheckedChanged(sender As Object, e As EventArgs) Handles ImportRadioButton.CheckedChanged, DontImportRadioButton.CheckedChanged
