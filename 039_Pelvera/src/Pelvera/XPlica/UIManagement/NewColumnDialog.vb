@@ -109,7 +109,7 @@ Public Class NewColumnDialog
                         CboSource.Visible = False : txtSource.Text = "Folder 1/SubFolder 1"
                     ElseIf (String.Equals(Cbodestination.Text.Trim(), "Created", StringComparison.InvariantCultureIgnoreCase) Or String.Equals(Cbodestination.Text.Trim(), "Modified", StringComparison.InvariantCultureIgnoreCase)) Then
                         CboSource.Visible = False : txtSource.Visible = False
-                        SpecifyDateTimePicker.CustomFormat = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern + CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+                        SpecifyDateTimePicker.CustomFormat = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern + " " + CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
                     Else
                         LoadSourceForSpecificValue()
                         CboSource.Visible = False
@@ -199,7 +199,7 @@ Public Class NewColumnDialog
 
     Private Sub LoadSourceForSpecificValue()
         Try
-            txtSource.Text = "E.g label 1, label 2"
+            txtSource.Text = "E.g (label 1, label 2)"
             txtSource.ForeColor = Color.Gray
             txtSource.ReadOnly = False
         Catch ex As Exception
@@ -480,7 +480,7 @@ Public Class NewColumnDialog
     End Sub
 
     Private Sub browseSouceSharepointColumn_Click(sender As System.Object, e As System.EventArgs) Handles browseSouceSharepointColumn.Click
-        LoadFieldsFromSharepoint(CboSource, True)
+        LoadFieldsFromSharepoint(CboSource, False)
     End Sub
 
     ''' <summary>
@@ -514,9 +514,9 @@ Public Class NewColumnDialog
                         ElseIf Not loadDestinationField AndAlso Not sourceColumns.Contains(n) Then
                             sourceColumns.Add(n)
                         End If
-                        ' This selects the combo's first entry, not the name just added. The combo
-                        ' is non-empty here because it now holds that name.
-                        targetCombo.SelectedIndex = 0
+                        ' This selects the name just added. The combo holds that name here, so
+                        ' its index is found.
+                        targetCombo.SelectedIndex = targetCombo.Items.IndexOf(n)
                     Next
                 End If
             End If
