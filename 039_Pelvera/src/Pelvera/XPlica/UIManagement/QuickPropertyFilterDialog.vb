@@ -28,8 +28,8 @@ Public Class QuickPropertyFilterDialog
     End Property
 
     Private Sub OKButton_Click(sender As System.Object, e As System.EventArgs) Handles OKButton.Click
-        ' Only "*" and "!" are stripped from the ends, so "*!*" is rejected while "*a*" passes.
-        If (String.IsNullOrEmpty(txtValue.Text.Trim({"*"c, "!"c}))) Then
+        ' Whitespace is trimmed as in FilterValue, then "*" and "!" are stripped from the ends, so "*!*" is rejected while "*a*" passes.
+        If (String.IsNullOrEmpty(txtValue.Text.Trim().Trim({"*"c, "!"c}))) Then
             MessageBox.Show(My.Resources.InvalidPatternPleaseChoose, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
         End If
