@@ -154,7 +154,7 @@ Public Class SiteFilterConditions
         cboConnector.Name = ba.oc & counter
         txtSiteValue.Name = ba.nt & counter
         btnUpdater.Name = ba.of & counter
-        cboConnector.Name = ba.cww & counter
+        cboListType.Name = ba.dad & counter
         AddHandler cboProperty.SelectedIndexChanged, AddressOf OnSelectionChanged
         AddHandler cboOperator.SelectedIndexChanged, AddressOf OnChanged
         AddHandler btnUpdater.Click, AddressOf OnButtonClick
@@ -351,6 +351,7 @@ Public Class SiteFilterConditions
             If _selectedRow.Count > 0 Then
                 counter = counter - 1
                 Dim filterIndex As Integer = _selectedRow.First.Count
+                Dim removedRow As SiteFilterInfo = _selectedRow.First
                 controlList.Remove(_selectedRow.First)
                 ' The button is the sixth control of its row, so the five controls before it are
                 ' the rest of that row.
@@ -361,6 +362,12 @@ Public Class SiteFilterConditions
                 ControlPanel.Controls.RemoveAt(selectedCtrlInex - 3)
                 ControlPanel.Controls.RemoveAt(selectedCtrlInex - 4)
                 ControlPanel.Controls.RemoveAt(selectedCtrlInex - 5)
+                removedRow.PropertyValue.Dispose()
+                removedRow.OperatorValue.Dispose()
+                removedRow.ConstantValue.Dispose()
+                removedRow.SiteType.Dispose()
+                removedRow.ConnectorValue.Dispose()
+                removedRow.UpdaterValue.Dispose()
 
                 ' Renumbers the rows after the removed one. Example: with rows 1, 2 and 3,
                 ' removing row 2 moves old row 3 to list index 1, and it gets Count 2 and names
@@ -414,10 +421,6 @@ Public Class SiteFilterConditions
     ''' WebMetadataRules and the CAML query from all rows.
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' The list is cleared before validation, so it is rebuilt from scratch by the loop below.
-        _taskSettings.WebMetadataRules.Clear()
-        _taskSettings.WebRuleSettings.ApplyMigrationCondition = True
-        _taskSettings.WebRuleSettings.MigrateIfRuleSatisfied = True
         Dim isValid As Boolean = True
         If (Not (String.IsNullOrEmpty(cboProperty.Text))) Or (controlList.Count > 0) Then
             Dim currentRow As New SiteFilterInfo()
@@ -441,6 +444,10 @@ Public Class SiteFilterConditions
                 End If
             End If
             If isValid Then
+                ' The list is cleared only after validation, so it is rebuilt from scratch by the loop below.
+                _taskSettings.WebMetadataRules.Clear()
+                _taskSettings.WebRuleSettings.ApplyMigrationCondition = True
+                _taskSettings.WebRuleSettings.MigrateIfRuleSatisfied = True
                 If controlList.Count > 0 Then
                     ' The committed rows take the first Count * 6 controls, so this is the pending
                     ' row's first control. Example: 2 committed rows gives index 12.
@@ -487,6 +494,10 @@ Public Class SiteFilterConditions
                     _camlQuery = String.Empty
                 End If
             End If
+        Else
+            _taskSettings.WebMetadataRules.Clear()
+            _taskSettings.WebRuleSettings.ApplyMigrationCondition = True
+            _taskSettings.WebRuleSettings.MigrateIfRuleSatisfied = True
         End If
         If isValid Then
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -519,7 +530,13 @@ Public Class SiteFilterConditions
             End If
         End If
         controlList.Clear()
+        counter = 0
+        Dim oldControls(ControlPanel.Controls.Count - 1) As Control
+        ControlPanel.Controls.CopyTo(oldControls, 0)
         ControlPanel.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
         AddRow()
     End Sub
 
