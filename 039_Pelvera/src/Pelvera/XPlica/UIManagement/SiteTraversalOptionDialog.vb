@@ -274,10 +274,12 @@ Public Class SiteTraversalOptionDialog
     Private Sub SiteTraversalOptionDialog_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         '<task id="N36_T008" date="23-04-2007">
         ' To add the icon image
-        imgSelectedSite.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using infoIcon As New System.Drawing.Icon(SystemIcons.Information, 16, 16)
+            imgSelectedSite.Image = infoIcon.ToBitmap()
 
-        ' 16 by 16 matches the picture boxes, which stretch their image.
-        DiffPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
+            ' 16 by 16 matches the picture boxes, which stretch their image.
+            DiffPictureBox.Image = infoIcon.ToBitmap()
+        End Using
         '</task>         
 
 
