@@ -362,12 +362,12 @@ Partial Public Class TaskActivityViewer
         Protected Overridable Sub Dispose(ByVal disposing As Boolean)
             If Not Me.disposedValue Then
                 If disposing Then
-                    If Not connection Is Nothing Then
-                        If connection.State <> ConnectionState.Closed Then
-                            connection.Close()
+                    If Not xlsConnection Is Nothing Then
+                        If xlsConnection.State <> ConnectionState.Closed Then
+                            xlsConnection.Close()
                         End If
-                        connection.Dispose()
-                        connection = Nothing
+                        xlsConnection.Dispose()
+                        xlsConnection = Nothing
                     End If
                     If Not activityFileResultAdapter Is Nothing Then
                         activityFileResultAdapter.Dispose()
@@ -407,9 +407,9 @@ Partial Public Class TaskActivityViewer
                     sheetName = ""
                 End If
             Catch ex As Exception
-                ' The exception is logged and not rethrown. The caller gets whatever name had been
-                ' assigned before the failure.
+                ' The exception is logged and then rethrown to the caller.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.TaskActivityViewer, My.Resources.CreateResultSheet, ex.Message)
+                Throw
             End Try
             Return sheetName
         End Function
@@ -529,12 +529,12 @@ Partial Public Class TaskActivityViewer
         Protected Overridable Sub Dispose(ByVal disposing As Boolean)
             If Not Me.disposedValue Then
                 If disposing Then
-                    If Not connection Is Nothing Then
-                        If connection.State <> ConnectionState.Closed Then
-                            connection.Close()
+                    If Not xlsConnection Is Nothing Then
+                        If xlsConnection.State <> ConnectionState.Closed Then
+                            xlsConnection.Close()
                         End If
-                        connection.Dispose()
-                        connection = Nothing
+                        xlsConnection.Dispose()
+                        xlsConnection = Nothing
                     End If
                     If Not activityFileResultAdapter Is Nothing Then
                         activityFileResultAdapter.Dispose()
@@ -572,6 +572,7 @@ Partial Public Class TaskActivityViewer
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.TaskActivityViewer, My.Resources.CreateResultSheet, ex.Message)
+                Throw
             End Try
             Return sheetName
         End Function
@@ -771,6 +772,7 @@ Partial Public Class TaskActivityViewer
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.TaskActivityViewer, My.Resources.CreateResultSheet, ex.Message)
+                Throw
             End Try
             Return sheetName
         End Function
