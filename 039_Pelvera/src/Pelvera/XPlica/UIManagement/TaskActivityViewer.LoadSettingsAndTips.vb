@@ -403,6 +403,7 @@ Namespace Pelvera.XPlica.UIManagement
 				' name, so the pane then shows the ba.bze() text instead.
 				If resolutionTipsStream IsNot Nothing Then
 					webControl.DocumentStream = resolutionTipsStream
+					resolutionTipsStream = Nothing
 					webControl.Refresh()
 				Else
 					webControl.DocumentText = ba.bze()
@@ -413,7 +414,7 @@ Namespace Pelvera.XPlica.UIManagement
 				webControl.DocumentText = ba.bzf() & ex.Message & ba.bzg()
 				ErrorLog.ActiveErrorLogWriter.WriteToLog(ba.ªШ(), ba.bzh(), ex)
 			Finally
-				' The stream is closed and released whether loading succeeded or failed.
+				' The stream is closed and released unless it was handed to the browser.
 				If resolutionTipsStream IsNot Nothing Then
 					resolutionTipsStream.Close()
 					resolutionTipsStream.Dispose()
