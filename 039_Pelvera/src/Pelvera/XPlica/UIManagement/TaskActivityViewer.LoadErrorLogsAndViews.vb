@@ -95,8 +95,8 @@ Namespace Pelvera.XPlica.UIManagement
                     If TypeOf loader Is TaskErrorSaveHandler Then
                         ' This method sets TotalRowCount only once, before OnPrepare, so the
                         ' loader must lower it as pages are consumed or this loop never ends. It
-                        ' also ends when a page throws, because the Catch clears ReadSuccess. Exit
-                        ' While on cancel leaves only the inner loop.
+                        ' also ends when a page throws, because the Catch clears ReadSuccess. A
+                        ' cancel also clears ReadSuccess, so the outer loop ends as well.
                         While (loader.TotalRowCount > 0 And ReadSuccess)
                             Try
                                 loader.OnBeginPage()
@@ -141,6 +141,7 @@ Namespace Pelvera.XPlica.UIManagement
                                     Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt(IterationCount / _NoOfRows * 100))
 
                                     If (Me.processStatusUpdater.IsCancelRequested) Then
+                                        ReadSuccess = False
                                         Exit While
                                     End If
                                 End While
@@ -269,7 +270,7 @@ Namespace Pelvera.XPlica.UIManagement
                 ' A failed setup or a zero count skips reading and adds the message row.
                 If (ReadSuccess And _NoOfRows > 0 And ListReader IsNot Nothing) Then
                     ' The loader must lower TotalRowCount per page for this loop to end. A page
-                    ' error also ends it by clearing ReadSuccess.
+                    ' error or a cancel also ends it by clearing ReadSuccess.
                     While (loader.TotalRowCount > 0 And ReadSuccess)
                         Try
                             loader.OnBeginPage()
@@ -299,6 +300,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 IterationCount = IterationCount + 1
                                 Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt(IterationCount / _NoOfRows * 100))
                                 If (Me.processStatusUpdater.IsCancelRequested) Then
+                                    ReadSuccess = False
                                     Exit While
                                 End If
                             End While
@@ -377,8 +379,8 @@ Namespace Pelvera.XPlica.UIManagement
                 Me.processStatusUpdater.CanCancel = True
                 ' A failed setup or a zero count skips reading and adds the message row.
                 If (ReadSuccess And _NoOfRows > 0 And ListReader IsNot Nothing) Then
-                    ' The loop ends only when the loader lowers TotalRowCount to zero or a page
-                    ' throws.
+                    ' The loop ends when the loader lowers TotalRowCount to zero, a page throws
+                    ' or the user cancels.
                     While (loader.TotalRowCount > 0 And ReadSuccess)
                         Try
                             loader.OnBeginPage()
@@ -407,6 +409,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 IterationCount = IterationCount + 1
                                 Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt(IterationCount / _NoOfRows * 100))
                                 If (Me.processStatusUpdater.IsCancelRequested) Then
+                                    ReadSuccess = False
                                     Exit While
                                 End If
                             End While
