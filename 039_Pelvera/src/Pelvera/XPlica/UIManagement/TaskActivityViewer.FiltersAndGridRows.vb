@@ -397,7 +397,7 @@ Namespace Pelvera.XPlica.UIManagement
 
         Private Sub TaskDetailsBrowser_Navigating(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs)
             Dim currentTaskSettings As TaskSettings = Nothing
-            Dim dataFileViewer As DataFileViewerDialog
+            Dim dataFileViewer As DataFileViewerDialog = Nothing
 
             Try
                 ' Links in the task details page are matched by URL path. Cancelling the
@@ -459,6 +459,9 @@ Namespace Pelvera.XPlica.UIManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskActivityViewingCaption, TaskDetailsBrowserCaption, ex.Message)
             Finally
                 currentTaskSettings = Nothing
+                If dataFileViewer IsNot Nothing Then
+                    dataFileViewer.Dispose()
+                End If
             End Try
         End Sub
 #End Region
