@@ -383,7 +383,7 @@ Partial Public Class TaskActivityViewer
                             If exportedColumnList.Length > 0 Then
                                 Dim contentTypeNames As New List(Of String)
                                 AddRow(resultTable, New Object() {MessageConstants.ContentTypes, MessageConstants.ExportedContentTypes})
-                                AddRow(resultTable, New Object() {SortLiteral.Name_ASC, MessageConstants.Name, MessageConstants.ExportStatus})
+                                AddRow(resultTable, New Object() {String.Empty, MessageConstants.Name, MessageConstants.ExportStatus})
 
                                 ' Names are lowercased on both sides so the match below ignores
                                 ' case. For example, "Title" and "title" match.
@@ -419,7 +419,7 @@ Partial Public Class TaskActivityViewer
                             Dim mappedFieldList As DataRow() = associatedFieldRows.Select(FilterExpr.IndexMapping & StringFormat.Quotes(exportIndex), SortLiteral.SourceColumnName_ASC)
                             If mappedFieldList.Length > 0 Then
                                 AddRow(resultTable, New Object() {MessageConstants.ColumnExportHeading, MessageConstants.TargetColumn})
-                                AddRow(resultTable, New Object() {String.Empty, MessageConstants.SourceColumn, MessageConstants.SourceColumn, MessageConstants.ExportStatus})
+                                AddRow(resultTable, New Object() {String.Empty, MessageConstants.SourceColumn, MessageConstants.TargetColumn, MessageConstants.ExportStatus})
                                 Dim required As Boolean = False
                                 Dim columnSourceType As SourceType = SourceType.List
                                 Dim libColName As String
@@ -440,7 +440,7 @@ Partial Public Class TaskActivityViewer
                                             libColName = libColName & MessageConstants.OpeningBracket & libColumn.Type & MessageConstants.ClosingBracket
                                         End If
                                         AddRow(resultTable, New Object() {String.Empty, _
-                                                                             libColumn.SourceColumnName & MessageConstants.OpeningBracket & libColumn.SourceColumnType & MessageConstants.ClosingParenthesis, _
+                                                                             libColumn.SourceColumnName & MessageConstants.OpeningBracket & libColumn.SourceColumnType & MessageConstants.ClosingBracket, _
                                                                              libColName & IIf(required, MessageConstants.Mandatory, ""),
                                                                              IIf(columnSourceType = SourceType.List, MessageConstants.ContentTypes_List_Source, MessageConstants.ContentTypes_List_Destination)})
                                     Catch ex As Exception
