@@ -432,7 +432,7 @@ Public Class SourceSitePage
             ' to the wrapper's message.
             If ex.InnerException IsNot Nothing Then
                 If TypeOf (ex.InnerException) Is System.Web.Services.Protocols.SoapException Then
-                    errorMessage = CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
+                    errorMessage = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, ex.InnerException.Message, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
                 Else
                     errorMessage = ex.InnerException.Message
                 End If
