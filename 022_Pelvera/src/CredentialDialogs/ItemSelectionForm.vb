@@ -776,7 +776,7 @@ Public Class ItemSelectionForm
         Catch operationError As OperationException
             If operationError.InnerException IsNot Nothing Then
                 If TypeOf operationError.InnerException Is SoapException Then
-                    m_connectError = CType(operationError.InnerException, SoapException).Detail.InnerText
+                    m_connectError = If(CType(operationError.InnerException, SoapException).Detail Is Nothing, operationError.InnerException.Message, CType(operationError.InnerException, SoapException).Detail.InnerText)
                 Else
                     m_connectError = operationError.InnerException.Message
                 End If
