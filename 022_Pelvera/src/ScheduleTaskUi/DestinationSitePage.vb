@@ -414,7 +414,7 @@ Public Class DestinationSitePage
                 ' A SOAP fault reports its detail text; other wrapped errors report the inner
                 ' message.
                 If TypeOf ex.InnerException Is System.Web.Services.Protocols.SoapException Then
-                    connectError = (CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
+                    connectError = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, ex.InnerException.Message, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
                 Else
                     connectError = ex.InnerException.Message
                 End If
