@@ -400,7 +400,7 @@ Namespace SiteWizard
                 If Not ex.InnerException Is Nothing Then
                     If TypeOf ex.InnerException Is SoapException Then
                         ' For a SOAP fault the server's message is in Detail, not in Message.
-                        Me.WebServiceErrorMessage = CType(ex.InnerException, SoapException).Detail.InnerText
+                        Me.WebServiceErrorMessage = If(CType(ex.InnerException, SoapException).Detail Is Nothing, ex.InnerException.Message, CType(ex.InnerException, SoapException).Detail.InnerText)
                     Else
                         Me.WebServiceErrorMessage = ex.InnerException.Message
                     End If
