@@ -366,7 +366,7 @@ Namespace SiteWizard
             Catch ex As OperationException
                 If Not ex.InnerException Is Nothing Then
                     If TypeOf (ex.InnerException) Is SoapException Then
-                        errorWhileValidating = DirectCast(ex.InnerException, SoapException).Detail.InnerText
+                        errorWhileValidating = If(DirectCast(ex.InnerException, SoapException).Detail Is Nothing, ex.InnerException.Message, DirectCast(ex.InnerException, SoapException).Detail.InnerText)
                     Else
                         errorWhileValidating = ex.InnerException.Message
                     End If
