@@ -416,7 +416,7 @@ Public Class DestinationSitePage
                 ' message is used instead.
                 If TypeOf ex.InnerException Is System.Web.Services.Protocols.SoapException Then
 
-                    errorMessage = CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
+                    errorMessage = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
 
                     If String.IsNullOrEmpty(errorMessage) Then
                         errorMessage = ex.InnerException.Message
