@@ -454,7 +454,7 @@ Partial Public Class SiteCredentialPage
                     ' reason. If that text is empty, the exception message is used.
                     If (TypeOf (remoteError.InnerException) Is System.Web.Services.Protocols.SoapException) Then
 
-                        errorMessage = CType(remoteError.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
+                        errorMessage = If(CType(remoteError.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, CType(remoteError.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
 
                         If String.IsNullOrEmpty(errorMessage) Then
                             errorMessage = remoteError.InnerException.Message
