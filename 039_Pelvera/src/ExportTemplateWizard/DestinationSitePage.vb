@@ -428,7 +428,7 @@ Public Class DestinationSitePage
                 If TypeOf remotingEx.InnerException Is SoapException Then
                     ' SOAP faults carry the server message in Detail. When that is empty the inner
                     ' exception message is used.
-                    Me.validateStatus = DirectCast(remotingEx.InnerException, SoapException).Detail.InnerText
+                    Me.validateStatus = If(DirectCast(remotingEx.InnerException, SoapException).Detail Is Nothing, String.Empty, DirectCast(remotingEx.InnerException, SoapException).Detail.InnerText)
 
                     If [String].IsNullOrEmpty(Me.validateStatus) Then
                         Me.validateStatus = remotingEx.InnerException.Message
