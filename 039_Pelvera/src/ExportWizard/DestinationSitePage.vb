@@ -471,7 +471,7 @@ Partial Public Class DestinationSitePage
         Catch ex As __n9571a7e38acef1757c493517.ProcessException
             If ex.InnerException IsNot Nothing Then
                 If TypeOf ex.InnerException Is System.Web.Services.Protocols.SoapException Then
-                    _sitesError = CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
+                    _sitesError = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
                     If String.IsNullOrEmpty(_sitesError) Then
                         _sitesError = ex.InnerException.Message
                     End If
