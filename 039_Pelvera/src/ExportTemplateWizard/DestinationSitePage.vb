@@ -228,10 +228,14 @@ Public Class DestinationSitePage
                     Me.Refresh()
 
                     If Me.validateStatus = [String].Empty Then
-                        Me.URLTextBox.Tag = Me.webSever.Url
+                        If Me.webSever IsNot Nothing Then
+                            Me.URLTextBox.Tag = Me.webSever.Url
+                        Else
+                            Me.URLTextBox.Tag = ""
+                        End If
 
-                        ' A failed service check is only a warning. Tag keeps the web URL, so
-                        ' validation still succeeds.
+                        ' A failed service check is only a warning. Tag keeps the web URL when a
+                        ' web was connected, so validation then still succeeds.
                         If Not Me.xplicaService = [String].Empty Then
                             ShowMessage(Me.URLTextBox, Me.xplicaService, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Logging.LogService.GetInstance().WriteToLog("ConnectToWebView", "Exception in Connecting to web:{0} : {1} ", New Object() {Me.URLTextBox.Text, Me.xplicaService})
@@ -254,6 +258,7 @@ Public Class DestinationSitePage
             End If
 
         Catch ex As Exception
+            Me.URLTextBox.Tag = ""
             ShowMessage(Me.URLTextBox, ex.Message, Logging.LogService.GetInstance().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Logging.LogService.GetInstance().WriteToLog("ConnectToWebView", "Exception in ValidateConnection", ex.Message)
         End Try
@@ -472,8 +477,9 @@ Public Class DestinationSitePage
 
     Private Sub BrowseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
         ' The dialog may change stored profiles, so the list is reloaded after it closes.
-        Dim dialogObject As New CollectRequests.SiteBrowserDialog
-        dialogObject.ShowDialog(Me)
+        Using dialogObject As New CollectRequests.SiteBrowserDialog
+            dialogObject.ShowDialog(Me)
+        End Using
         Me.LoadUserProfiles()
     End Sub
 
