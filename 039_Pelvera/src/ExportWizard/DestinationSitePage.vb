@@ -499,6 +499,7 @@ Partial Public Class DestinationSitePage
     Private Sub CredentialsDialogButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CredentialsDialogButton.Click
         Dim profileManager As New MetadataViewer.ProfileManagerForm
         profileManager.ShowDialog(Me)
+        profileManager.Dispose()
         PopulateSiteCredential()
     End Sub
 
