@@ -520,6 +520,7 @@ Namespace ExportWizard
         Private Sub UserContextButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UserContextButton.Click
             Dim profileManager As New MetadataViewer.ProfileManagerForm
             profileManager.ShowDialog(Me)
+            profileManager.Dispose()
             LoadUserNames()
         End Sub
 
