@@ -119,11 +119,7 @@ Partial Public Class CredentialForm
             If Not SlideDirectories Is Nothing Then
                 For Each slidePath In SlideDirectories
                     slideInfo = New FileInfo(slidePath)
-                    ' Replace removes every occurrence of the extension, not only the trailing
-                    ' one. For example, "a.cfg.cfg" becomes "a". A file with no extension passes
-                    ' an empty string, which makes Replace throw and ends loading through the
-                    ' catch below.
-                    slideFileName = slideInfo.Name.Replace(slideInfo.Extension, "")
+                    slideFileName = System.IO.Path.GetFileNameWithoutExtension(slideInfo.Name)
                     slideNode = New TreeNode(slideFileName)
                     slideNode.ImageIndex = 1
                     slideNode.SelectedImageIndex = 1
@@ -146,7 +142,7 @@ Partial Public Class CredentialForm
                 group2Names.Clear()
                 For Each mappingtarget In navigations
                     navigationInfo = New FileInfo(mappingtarget)
-                    navigationFileName = navigationInfo.Name.Replace(navigationInfo.Extension, "")
+                    navigationFileName = System.IO.Path.GetFileNameWithoutExtension(navigationInfo.Name)
                     navigationNode = New TreeNode(navigationFileName)
                     navigationNode.ImageIndex = 2
                     navigationNode.SelectedImageIndex = 2
@@ -167,7 +163,7 @@ Partial Public Class CredentialForm
             If Not assetfilesdirectories Is Nothing Then
                 For Each assetPath In assetfilesdirectories
                     assetInfo = New FileInfo(assetPath)
-                    assetFileName = assetInfo.Name.Replace(assetInfo.Extension, "")
+                    assetFileName = System.IO.Path.GetFileNameWithoutExtension(assetInfo.Name)
                     assetNode = New TreeNode(assetFileName)
                     assetNode.ImageIndex = 3
                     assetNode.SelectedImageIndex = 3
