@@ -319,9 +319,7 @@ Namespace ActivityExport
                     If filecollDomains.Count > 0 Then
                         For Each strFileName As String In filecollDomains
                             Dim fi As FileInfo = New FileInfo(strFileName)
-                            ' Replace removes every occurrence of the extension text, not just the
-                            ' trailing one, so "a.xml.b.xml" becomes "a.b".
-                            Dim dirName As String = fi.Name.Replace(fi.Extension, "")
+                            Dim dirName As String = System.IO.Path.GetFileNameWithoutExtension(fi.Name)
                             Dim dirNode As TreeNode = New TreeNode(dirName, 1, 15)
                             ' The image indexes passed to the constructor are overwritten here, so
                             ' 10 is shown both selected and unselected.
@@ -357,7 +355,7 @@ Namespace ActivityExport
                         userMappingNames.Clear()
                         For Each strFileName As String In filecollmapping
                             Dim fi As FileInfo = New FileInfo(strFileName)
-                            Dim dirName As String = fi.Name.Replace(fi.Extension, "")
+                            Dim dirName As String = System.IO.Path.GetFileNameWithoutExtension(fi.Name)
                             Dim dirNode As TreeNode = New TreeNode(dirName, 2, 15)
                             dirNode.ImageIndex = 10
                             dirNode.SelectedImageIndex = 10
@@ -389,7 +387,7 @@ Namespace ActivityExport
                     If filecollPermissions.Count > 0 Then
                         For Each strFileName As String In filecollPermissions
                             Dim fi As FileInfo = New FileInfo(strFileName)
-                            Dim dirName As String = fi.Name.Replace(fi.Extension, "")
+                            Dim dirName As String = System.IO.Path.GetFileNameWithoutExtension(fi.Name)
                             Dim dirNode As TreeNode = New TreeNode(dirName, 3, 15)
                             dirNode.ImageIndex = 10
                             dirNode.SelectedImageIndex = 10
