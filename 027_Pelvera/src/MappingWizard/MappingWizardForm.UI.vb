@@ -297,10 +297,7 @@ Partial Public Class MappingWizardForm
                 If subdirectoryEntriesPM.Count > 0 Then
                     For Each strmapDP As String In subdirectoryEntriesPM
                         Dim strT1 As New System.IO.FileInfo(strmapDP)
-                        ' Replace removes every occurrence of the extension text, not only the
-                        ' trailing one. For example, "a.xml.b.xml" with extension ".xml" becomes
-                        ' "a.b".
-                        Dim strName1 As String = (strT1.Name.Replace(strT1.Extension, ""))
+                        Dim strName1 As String = System.IO.Path.GetFileNameWithoutExtension(strT1.Name)
                         Dim nodeItem1 As TreeNode = New TreeNode(strName1, 1, 15)
                         ' The image indexes given to the constructor are overwritten here, so the
                         ' node shows image 10 both selected and unselected.
@@ -341,7 +338,7 @@ Partial Public Class MappingWizardForm
                     userMappingNames.Clear()
                     For Each strmapCM As String In subdirectoryEntriesCM
                         Dim strT2 As New System.IO.FileInfo(strmapCM)
-                        Dim strName2 As String = (strT2.Name.Replace(strT2.Extension, ""))
+                        Dim strName2 As String = System.IO.Path.GetFileNameWithoutExtension(strT2.Name)
                         Dim nodeItem2 As TreeNode = New TreeNode(strName2, 2, 15)
                         nodeItem2.ImageIndex = 10
                         nodeItem2.SelectedImageIndex = 10
@@ -376,7 +373,7 @@ Partial Public Class MappingWizardForm
                 If subdirectoryEntriesPrMM.Count > 0 Then
                     For Each strmapPM As String In subdirectoryEntriesPrMM
                         Dim strT4 As New System.IO.FileInfo(strmapPM)
-                        Dim strName3 As String = (strT4.Name.Replace(strT4.Extension, ""))
+                        Dim strName3 As String = System.IO.Path.GetFileNameWithoutExtension(strT4.Name)
                         Dim nodeItem3 As TreeNode = New TreeNode(strName3, 3, 15)
                         nodeItem3.ImageIndex = 10
                         nodeItem3.SelectedImageIndex = 10
