@@ -430,9 +430,7 @@ Friend Class TemplateSettingsPage
                             For Each fileName In FileEntries
                                 fileInfor = New System.IO.FileInfo(fileName)
 
-                                ' Removes every occurrence of the extension text in the name. For
-                                ' "a.x.x", Extension is ".x" and the result is "a".
-                                temp_fileName = fileInfor.Name.Replace(fileInfor.Extension, "")
+                                temp_fileName = System.IO.Path.GetFileNameWithoutExtension(fileInfor.Name)
 
                                 Me.PermissionMappingComboBox.Items.Add(temp_fileName)
                             Next
@@ -447,7 +445,7 @@ Friend Class TemplateSettingsPage
                             For Each fileName In FileEntries
                                 fileInfor = New System.IO.FileInfo(fileName)
 
-                                temp_fileName = fileInfor.Name.Replace(fileInfor.Extension, "")
+                                temp_fileName = System.IO.Path.GetFileNameWithoutExtension(fileInfor.Name)
 
                                 Me.ListCreationOptionComboBox.Items.Add(temp_fileName)
                             Next
