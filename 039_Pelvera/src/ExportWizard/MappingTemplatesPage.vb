@@ -507,10 +507,7 @@ Public Class MappingTemplatesPage
                             For Each fileName As String In files
                                 Dim oFileInfo As New System.IO.FileInfo(fileName)
                                 Dim sFileName As String
-                                ' Replace removes every occurrence of the extension text, not just
-                                ' the suffix. For example, "a.xml.b.xml" with Extension ".xml"
-                                ' becomes "a.b".
-                                sFileName = oFileInfo.Name.Replace(oFileInfo.Extension, "")
+                                sFileName = System.IO.Path.GetFileNameWithoutExtension(oFileInfo.Name)
                                 PermissionMappingCombo.Items.Add(sFileName)
                             Next
                         End If
@@ -524,7 +521,7 @@ Public Class MappingTemplatesPage
                             For Each fileName As String In files
                                 Dim oFileInfo As New System.IO.FileInfo(fileName)
                                 Dim sFileName As String
-                                sFileName = oFileInfo.Name.Replace(oFileInfo.Extension, "")
+                                sFileName = System.IO.Path.GetFileNameWithoutExtension(oFileInfo.Name)
                                 ListCreationOptionCombo.Items.Add(sFileName)
                             Next
 
