@@ -601,7 +601,7 @@ Public Class MappingView
                         Dim finfo As New FileInfo(file)
                         ' The file's own extension is stripped, e.g. "Sales.xml" gives "Sales".
                         ' Domain and user names strip SettingsFileExtentionConst instead.
-                        Dim name As String = finfo.Name.Replace(finfo.Extension, "")
+                        Dim name As String = System.IO.Path.GetFileNameWithoutExtension(finfo.Name)
                         permissionMappingCombo.Items.Add(name)
                     Next
                 End If
@@ -613,7 +613,7 @@ Public Class MappingView
                 If ListCreationOptionNames.Length > 0 Then
                     For Each file As String In ListCreationOptionNames
                         Dim finfo As New FileInfo(file)
-                        Dim name As String = finfo.Name.Replace(finfo.Extension, "")
+                        Dim name As String = System.IO.Path.GetFileNameWithoutExtension(finfo.Name)
                         listCreationCombo.Items.Add(name)
                     Next
                 End If
