@@ -310,9 +310,7 @@ Friend Class SourceListColumnView
                         Dim itemName As String
                         For Each file As String In files
                             Dim fileInfo As New System.IO.FileInfo(file)
-                            ' Replace removes every occurrence of the extension text, not only the
-                            ' suffix. For example, "a.x.x" becomes "a".
-                            itemName = fileInfo.Name.Replace(fileInfo.Extension, "")
+                            itemName = System.IO.Path.GetFileNameWithoutExtension(fileInfo.Name)
                             cmbColumnCreationSettings.Items.Add(itemName)
                         Next
                     End If
