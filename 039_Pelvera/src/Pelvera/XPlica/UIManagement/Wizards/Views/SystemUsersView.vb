@@ -547,12 +547,7 @@ Public Class SystemUsersView
                         If columnCreationOptions.Length > 0 Then
                             For Each file As String In columnCreationOptions
                                 Dim fi As New System.IO.FileInfo(file)
-                                ' Replace removes every occurrence of the extension text, so
-                                ' "v.txt.txt" becomes "v". A file with no extension gives an empty
-                                ' Extension, and String.Replace throws on an empty search string.
-                                ' The Catch then stops listing the remaining folders, and the
-                                ' Finally still resets the selections.
-                                Dim fileName As String = fi.Name.Replace(fi.Extension, String.Empty)
+                                Dim fileName As String = System.IO.Path.GetFileNameWithoutExtension(fi.Name)
                                 Me.cmbColumnCreationSettings.Items.Add(fileName)
                             Next
                         End If
@@ -564,7 +559,7 @@ Public Class SystemUsersView
                             For Each file As String In permissionMappingFiles
                                 Dim fi As New System.IO.FileInfo(file)
                                 ' The same extension rule as the column creation list applies.
-                                Dim fileName As String = fi.Name.Replace(fi.Extension, String.Empty)
+                                Dim fileName As String = System.IO.Path.GetFileNameWithoutExtension(fi.Name)
                                 permissionMappingCombo.Items.Add(fileName)
                             Next
                         End If
@@ -576,7 +571,7 @@ Public Class SystemUsersView
                             For Each file As String In listCreationOptionFiles
                                 Dim fi As New System.IO.FileInfo(file)
                                 ' The same extension rule as the column creation list applies.
-                                Dim fileName As String = fi.Name.Replace(fi.Extension, String.Empty)
+                                Dim fileName As String = System.IO.Path.GetFileNameWithoutExtension(fi.Name)
                                 listCreationCombo.Items.Add(fileName)
                             Next
                         End If
