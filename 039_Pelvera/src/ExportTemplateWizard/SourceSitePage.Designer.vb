@@ -140,7 +140,7 @@ Partial Class SourceSitePage
         'HelpPictureBox
         '
         Me.HelpPictureBox.Image = Global.My.Resources.Resources.ViewSampleFilesIcon2
-        Me.HelpPictureBox.Location = New System.Drawing.Point(534, 106)
+        Me.HelpPictureBox.Location = New System.Drawing.Point(55, 28)
         Me.HelpPictureBox.Name = "HelpPictureBox"
         Me.HelpPictureBox.Size = New System.Drawing.Size(16, 16)
         Me.HelpPictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
