@@ -161,7 +161,7 @@ Partial Class DestinationSitePage
         'pbCredentialsInfo
         '
         Me.HelpIconPictureBox.Image = My.Resources.ViewSampleFilesIcon2
-        Me.HelpIconPictureBox.Location = New System.Drawing.Point(534, 106)
+        Me.HelpIconPictureBox.Location = New System.Drawing.Point(55, 28)
         Me.HelpIconPictureBox.Name = "pbCredentialsInfo"
         Me.HelpIconPictureBox.Size = New System.Drawing.Size(16, 16)
         Me.HelpIconPictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
