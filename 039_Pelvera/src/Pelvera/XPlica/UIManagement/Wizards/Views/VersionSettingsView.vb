@@ -102,10 +102,12 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
 					Case FileOptions.ExportVersionType.NRANGE
 						VersionRangeOption.Checked = True
 						VersionRangeLastOption.Checked = True
+						_versionNRange = _fileOptions.VersionNRange
 						VersionRangeNTextBox.Text = _fileOptions.VersionNRange
 					Case FileOptions.ExportVersionType.NDAYRANGE
 						VersionRangeOption.Checked = True
 						VersionRangeLastDaysOption.Checked = True
+						_versionNRange = _fileOptions.VersionNRange
 						VersionRangeNDayTextBox.Text = _fileOptions.VersionNRange
 				End Select
 			Catch ex As Exception
