@@ -153,6 +153,38 @@ Public Class ExportWizardTests
         Assert.Equal("Title equals A", Assert.Single(settings.ItemMetadataRules).DisplayRule)
     End Sub
 
+    ' Job 5: a level switched from conditional back to copy-everything saves its conditions off.
+    <Fact>
+    Public Sub MigrationRulesPageTurnsTheItemConditionsOffWhenCopyEverythingIsChosen()
+        Dim settings As New TaskSettings()
+        settings.TaskName = "RulesTask"
+        settings.ItemRuleSettings.ApplyMigrationCondition = True
+        settings.ItemMetadataRules.Add(New MigrationRules("Title equals A", "Title|Eq|A"))
+        Using page As New ExportWizard.MigrationRulesPage("MigrationRules", settings)
+            page.Load()
+            Find(Of RadioButton)(page, ExportWizard.Strings2.ggf).Checked = True
+            page.Save()
+        End Using
+
+        Assert.False(settings.ItemRuleSettings.ApplyMigrationCondition)
+        Assert.Empty(settings.ItemMetadataRules)
+    End Sub
+
+    ' Job 5: the version page keeps a stored version count when the wizard saves it without validating (going back).
+    <Fact>
+    Public Sub ExportVersionPageKeepsTheStoredVersionCountWhenSavedWithoutValidating()
+        Dim settings As New TaskSettings()
+        settings.FileOptions.VersionType = FileOptions.ExportVersionType.NVersion
+        settings.FileOptions.VersionNRange = 5
+        Using page As New ExportWizard.ExportVersionPage("ExportVersion", settings)
+            page.Load()
+            page.Save()
+        End Using
+
+        Assert.Equal(FileOptions.ExportVersionType.NVersion, settings.FileOptions.VersionType)
+        Assert.Equal(5, settings.FileOptions.VersionNRange)
+    End Sub
+
     ' Job 6: the publish wizard's source site page shows a task's stored sign-in: its authentication and the stored
     ' profile, with the password masked.
     <Fact>
