@@ -139,6 +139,10 @@ Public Class ProxySettingsForm
         If (ValidateFormFields()) Then
             Try
 
+                If proxySettings Is Nothing Then
+                    proxySettings = New HttpProxySettings
+                End If
+
                 If NoProxyRadioButton.Checked Then
                     proxySettings.Kind = ProxyKind.NotUsed
                     ' Only manual-proxy fields are cleared. CredentialKind and ProfileName keep
