@@ -192,8 +192,9 @@ Partial Public Class SharePointLoginForm
     End Sub
 
     Private Sub ProfileManagerButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ProfileManagerButton.Click
-        Dim frm As ProfileManagerDialog = New ProfileManagerDialog
-        frm.ShowDialog(Me)
+        Using frm As ProfileManagerDialog = New ProfileManagerDialog
+            frm.ShowDialog(Me)
+        End Using
         RefreshProfileList()
     End Sub
 
