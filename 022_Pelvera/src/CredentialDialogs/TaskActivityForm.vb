@@ -51,6 +51,7 @@ Public Class TaskActivityForm
             ' Before the first activation, OnActivated builds the tabs. After it, they are rebuilt
             ' here.
             If WasActivated Then
+                DisplayTaskMasterData()
                 DisplayTaskActivityPages()
                 Me.Refresh()
                 CurrentTaskActivityPageChanged()
@@ -73,13 +74,12 @@ Public Class TaskActivityForm
     ''Overrides OnActivated
     Private WasActivated As Boolean = False
     ''' <summary>
-    ''' All setup runs on the first activation only. The base call sits inside the guard, so
-    ''' Activated is raised only once.
+    ''' All setup runs on the first activation only. Activated is raised on every activation.
     ''' </summary>
     Protected Overrides Sub OnActivated(ByVal e As System.EventArgs)
+        MyBase.OnActivated(e)
         If Not WasActivated Then
             WasActivated = True
-            MyBase.OnActivated(e)
 
             ' redraw the form
             Me.Refresh()
