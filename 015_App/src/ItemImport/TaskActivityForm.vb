@@ -67,6 +67,7 @@ Partial Public Class TaskActivityForm
             ExportManager = CType(m_TaskViewer, IProcessStatusHost)
             ExportManager.[AddHandler](processStatusUpdater)
             If FirstActivation Then
+                SetTaskViewerInfo()
                 UpdateCurrentPage()
                 Me.Refresh()
                 SetCurrentTaskInfo()
@@ -89,11 +90,9 @@ Partial Public Class TaskActivityForm
     'On the first activation fills in the task details and builds the activity pages.
     '</summary>
     Protected Overrides Sub OnActivated(ByVal e As EventArgs)
-        ' Later activations return before MyBase.OnActivated, so Activated handlers only ever see
-        ' the first activation.
+        MyBase.OnActivated(e)
         If FirstActivation Then Return
         FirstActivation = True
-        MyBase.OnActivated(e)
         Me.Refresh() 'This refresh is required, for atleast the banner label to be visible.
         ' Must run before UpdateCurrentPage and SetCurrentTaskInfo. It copies the task name, type
         ' and log path into the viewer, and CheckExportedLogLength reads them from there.
