@@ -205,9 +205,10 @@ Namespace Pelvera.XPlica.UIManagement.Dialogs
 
         Private Sub MetadataDataGridView_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles MetadataDataGridView.CellClick
 
-            ' Clicking any cell toggles the row's check. Every row's selection is then resynced to
+            ' Clicking any row cell toggles the row's check. Every row's selection is then resynced to
             ' its check, because createFilteredDataTable reads SelectedRows rather than the check
-            ' values.
+            ' values. A header click (row -1) leaves the checks as they are.
+            If e.RowIndex < 0 Then Return
             If Not (MetadataDataGridView.CurrentRow.Cells(0).Value = True) Then
                 MetadataDataGridView.CurrentRow.Cells(0).Value = True
                 MetadataDataGridView.CurrentRow.Selected = True
