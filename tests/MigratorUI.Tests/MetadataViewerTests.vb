@@ -112,6 +112,28 @@ Public Class DataFileBrowserTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub HiddenColumnLeavesTheShownColumnsWithTheirOwnValues()
+        Dim source As New PagedTable()
+        source.File.Columns.Add(ExportWizard.Strings2.dxh())
+        source.File.Columns.Add("FileName")
+        source.File.Columns.Add("Title")
+        source.File.Rows.Add("x", "a.docx", "First")
+        source.File.Rows.Add("y", "b.docx", "Second")
+
+        Using browser As New MetadataViewer.MetadataBrowserForm()
+            browser.Source = source
+            browser.HasTotalRowCount = True
+            browser.Show()
+            Application.DoEvents()
+            Dim grid As DataGridView = FindGrid(browser)
+            Assert.Equal(2, grid.Columns.Count)
+            Assert.Equal(2, grid.Rows.Cast(Of DataGridViewRow).Count(Function(row) Not row.IsNewRow))
+            Assert.Equal("b.docx", grid.Rows(1).Cells(0).Value)
+            Assert.Equal("Second", grid.Rows(1).Cells(1).Value)
+        End Using
+    End Sub
+
     Private Shared Function FindGrid(ByVal parent As Control) As DataGridView
         For Each child As Control In parent.Controls
             If TypeOf child Is DataGridView Then Return DirectCast(child, DataGridView)
