@@ -323,14 +323,26 @@ Partial Public Class ActivityLogReport
         b = New System.Drawing.Bitmap(iconSize.Width, iconSize.Height)
         Dim newIcon As System.Drawing.Icon
 
-        Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(b)
+        Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(b), sourceBitmap As System.Drawing.Bitmap = SystemIcons.Information.ToBitmap()
             g.InterpolationMode = InterpolationMode.HighQualityBicubic
             ' The information icon is scaled into the bitmap with bicubic interpolation.
-            g.DrawImage(SystemIcons.Information.ToBitmap(), New Rectangle(System.Drawing.Point.Empty, iconSize))
+            g.DrawImage(sourceBitmap, New Rectangle(System.Drawing.Point.Empty, iconSize))
         End Using
-        newIcon = System.Drawing.Icon.FromHandle(b.GetHicon())
+        ' Icon.FromHandle does not own the handle from GetHicon, so the icon is cloned before the
+        ' handle is destroyed.
+        Dim iconHandle As IntPtr = b.GetHicon()
+        newIcon = CType(System.Drawing.Icon.FromHandle(iconHandle).Clone(), System.Drawing.Icon)
+        b.Dispose()
+        Try
+            DestroyIcon(iconHandle)
+        Catch ex As DllNotFoundException
+            ' Without user32 (Mono) the handle is not a user32 icon and is left as it is.
+        Catch ex As EntryPointNotFoundException
+        End Try
         Return newIcon
     End Function
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 #End Region
 
 #End Region
