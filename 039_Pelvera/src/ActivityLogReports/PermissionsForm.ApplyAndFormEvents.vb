@@ -67,22 +67,23 @@ Partial Public Class PermissionsForm
                     Case pageNodeIndex
                         Dim currNode As TreeNode = Nothing
                         Dim columnValue As String = Nothing
-                        Dim colDetail As New MappingNameDialog
-                        If String.Equals(nodeName, ReportStrings.NewMappingNodeText(), StringComparison.InvariantCultureIgnoreCase) Then
-                            colDetail.Text = ReportStrings.NewMappingDialogTitle()
-                            If colDetail.ShowDialog(CType(Me, IWin32Window)) = DialogResult.OK Then
-                                Dim no As New TreeNode(colDetail.MappingName, 4, 4)
-                                treeView.Nodes(pageNodeIndex).Nodes.Add(no)
-                                settingsMapping = MappingSettings.GetInstance(colDetail.MappingName)
-                                DirectCast(settingsMapping, MappingBase).SetColumnValues(colDetail.MappingName)
-                                pageDirty = False
+                        Using colDetail As New MappingNameDialog
+                            If String.Equals(nodeName, ReportStrings.NewMappingNodeText(), StringComparison.InvariantCultureIgnoreCase) Then
+                                colDetail.Text = ReportStrings.NewMappingDialogTitle()
+                                If colDetail.ShowDialog(CType(Me, IWin32Window)) = DialogResult.OK Then
+                                    Dim no As New TreeNode(colDetail.MappingName, 4, 4)
+                                    treeView.Nodes(pageNodeIndex).Nodes.Add(no)
+                                    settingsMapping = MappingSettings.GetInstance(colDetail.MappingName)
+                                    DirectCast(settingsMapping, MappingBase).SetColumnValues(colDetail.MappingName)
+                                    pageDirty = False
+                                Else
+                                    Return
+                                End If
                             Else
-                                Return
+                                settingsMapping = MappingSettings.GetInstance(nodeName)
+                                DirectCast(settingsMapping, MappingBase).SetColumnValues(nodeName)
                             End If
-                        Else
-                            settingsMapping = MappingSettings.GetInstance(nodeName)
-                            DirectCast(settingsMapping, MappingBase).SetColumnValues(nodeName)
-                        End If
+                        End Using
                         Dim columnList As List(Of MappingColumns) = settingsMapping.ColumnMapping.columns
                         columnList.Clear()
                         Dim name As String, spName As String, spType As String
@@ -118,26 +119,27 @@ Partial Public Class PermissionsForm
                             treeView.SelectedNode = currNode
                         End If
                     Case tableNodeIndex
-                        Dim colDetail As New MappingNameDialog
                         ' The placeholder node text means "create new". The user names the mapping
                         ' in the dialog, and Cancel leaves everything unchanged.
                         If String.Equals(ReportStrings.NewMappingNodeText(), nodeName, StringComparison.InvariantCultureIgnoreCase) Then
-                            colDetail.Text = ReportStrings.NewMappingDialogTitle()
-                            If colDetail.ShowDialog(CType(Me, IWin32Window)) = DialogResult.OK Then
-                                Dim no As New TreeNode(colDetail.MappingName, 5, 5)
-                                treeView.Nodes(tableNodeIndex).Nodes.Add(no)
-                                ' Registers the name first so the mapping exists even when the
-                                ' grid has no rows.
-                                MappingData.AddMapping(colDetail.MappingName)
-                                For Each row As DataGridViewRow In importColumnsGrid.Rows
-                                    MappingData.AddMapping(colDetail.MappingName, CStr(row.Cells(ReportStrings.ImportColumnCellKey()).Value), CStr(row.Cells(ReportStrings.ImportListCellKey()).Value))
-                                Next
-                                MappingData.SaveSettings()
-                                tableDirty = False
-                                treeView.SelectedNode = treeView.Nodes(tableNodeIndex).Nodes.Find(nodeName, False)(0)
-                            Else
-                                Return
-                            End If
+                            Using colDetail As New MappingNameDialog
+                                colDetail.Text = ReportStrings.NewMappingDialogTitle()
+                                If colDetail.ShowDialog(CType(Me, IWin32Window)) = DialogResult.OK Then
+                                    Dim no As New TreeNode(colDetail.MappingName, 5, 5)
+                                    treeView.Nodes(tableNodeIndex).Nodes.Add(no)
+                                    ' Registers the name first so the mapping exists even when the
+                                    ' grid has no rows.
+                                    MappingData.AddMapping(colDetail.MappingName)
+                                    For Each row As DataGridViewRow In importColumnsGrid.Rows
+                                        MappingData.AddMapping(colDetail.MappingName, CStr(row.Cells(ReportStrings.ImportColumnCellKey()).Value), CStr(row.Cells(ReportStrings.ImportListCellKey()).Value))
+                                    Next
+                                    MappingData.SaveSettings()
+                                    tableDirty = False
+                                    treeView.SelectedNode = no
+                                Else
+                                    Return
+                                End If
+                            End Using
                         Else
                             ' ClearColumns removes the columns of this mapping, and
                             ' MappingData.SaveSettings stores that before the method returns.
@@ -160,6 +162,8 @@ Partial Public Class PermissionsForm
                         End If
                     Case formNodeIndex
                         If (columnOptionsGrid.Rows.Count = 0 AndAlso allowEmptyMapping = False) Then
+                            columnOptionsMapping = ColumnCreationOptionsmanager.GetInstance(nodeName)
+                            DirectCast(columnOptionsMapping, MappingBase).SetColumnValues(nodeName)
                             columnOptionsMapping.columnOption.columns.Clear()
                             MessageBox.Show(ReportStrings.NoColumnsMessage(), ReportStrings.ColumnOptionsCaption(), MessageBoxButtons.OK, MessageBoxIcon.Information)
                             columnOptionsMapping.SaveSettings()
@@ -255,8 +259,8 @@ Partial Public Class PermissionsForm
         Try
             ModifyUserGridView_Helper(sourceUser, destinationUser)
         Catch ex As Exception
-            ' The failure is logged and marks listDirty, not mappingDirty.
-            listDirty = True
+            ' The failure is logged and marks mappingDirty, the flag of the user mappings.
+            mappingDirty = True
             LogService.GetInstance().WriteToLog(ReportStrings.UiLogSource(), ReportStrings.DomainEntryFailedMessage(), ex.Message)
         End Try
     End Sub
