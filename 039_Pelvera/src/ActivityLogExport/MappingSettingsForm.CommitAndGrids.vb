@@ -69,22 +69,23 @@ Partial Public Class MappingSettingsForm
                         userMapping.Save(False, False, True)
                         isPermMappingModified = False
                     Case mapView
-                        Dim selectMapping As New TemplateNameDialog
                         ' Saving the default or standard mapping never overwrites it. The user is
                         ' asked for a new name and the current columns are written under it as a
                         ' new mapping. Cancelling returns with nothing saved.
                         If String.Equals(selectedText, Strings2.DefaultMappingName(), StringComparison.InvariantCultureIgnoreCase) _
                             OrElse String.Equals(selectedText, Strings2.StandardColumnMappingName(), StringComparison.InvariantCultureIgnoreCase) Then
-                            selectMapping.Text = Strings2.NewMappingDialogTitle()
-                            If selectMapping.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                                Dim listNode As New TreeNode(selectMapping.TemplateName, 4, 4)
-                                Me.treeView1.Nodes(mapView).Nodes.Add(listNode)
-                                columnMapping = Pelvera.XPlica.MappingSettings.Create(selectMapping.TemplateName)
-                                columnMapping.ResetMapping(selectMapping.TemplateName)
-                                isMappingModified = False
-                            Else
-                                Return
-                            End If
+                            Using selectMapping As New TemplateNameDialog
+                                selectMapping.Text = Strings2.NewMappingDialogTitle()
+                                If selectMapping.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                                    Dim listNode As New TreeNode(selectMapping.TemplateName, 4, 4)
+                                    Me.treeView1.Nodes(mapView).Nodes.Add(listNode)
+                                    columnMapping = Pelvera.XPlica.MappingSettings.Create(selectMapping.TemplateName)
+                                    columnMapping.ResetMapping(selectMapping.TemplateName)
+                                    isMappingModified = False
+                                Else
+                                    Return
+                                End If
+                            End Using
                         Else
                             columnMapping = Pelvera.XPlica.MappingSettings.Create(selectedText)
                             columnMapping.ResetMapping(selectedText)
@@ -124,27 +125,26 @@ Partial Public Class MappingSettingsForm
                         columnMapping.Save()
                         isMappingModified = False
                     Case userPerm
-                        Dim selectUserPerm As New TemplateNameDialog
                         ' Only the default name gets a new-name prompt here. The standard column
                         ' name is handled as an ordinary mapping.
                         If String.Equals(Strings2.DefaultMappingName(), selectedText, StringComparison.InvariantCultureIgnoreCase) Then
-                            selectUserPerm.Text = Strings2.NewMappingDialogTitle()
-                            If selectUserPerm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                                Dim listNode As New TreeNode(selectUserPerm.TemplateName, 5, 5)
-                                Me.treeView1.Nodes(userPerm).Nodes.Add(listNode)
-                                ColumnDataStore.ResetUserPermmapping(selectUserPerm.TemplateName)
+                            Using selectUserPerm As New TemplateNameDialog
+                                selectUserPerm.Text = Strings2.NewMappingDialogTitle()
+                                If selectUserPerm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                                    Dim listNode As New TreeNode(selectUserPerm.TemplateName, 5, 5)
+                                    Me.treeView1.Nodes(userPerm).Nodes.Add(listNode)
+                                    ColumnDataStore.ResetUserPermmapping(selectUserPerm.TemplateName)
 
-                                For Each row As Windows.Forms.DataGridViewRow In uwvView.Rows
-                                    ColumnDataStore.ResetUserPermmapping(selectUserPerm.TemplateName, CStr(row.Cells(Strings2.SourceColumn()).Value), CStr(row.Cells(Strings2.TargetColumn()).Value))
-                                Next
-                                ColumnDataStore.Save()
-                                isUserPermMappingModified = False
-                                ' Selection goes back to the default node, not to the newly added
-                                ' one.
-                                treeView1.SelectedNode = treeView1.Nodes(userPerm).Nodes.Find(selectedText, False)(0)
-                            Else
-                                Return
-                            End If
+                                    For Each row As Windows.Forms.DataGridViewRow In uwvView.Rows
+                                        ColumnDataStore.ResetUserPermmapping(selectUserPerm.TemplateName, CStr(row.Cells(Strings2.SourceColumn()).Value), CStr(row.Cells(Strings2.TargetColumn()).Value))
+                                    Next
+                                    ColumnDataStore.Save()
+                                    isUserPermMappingModified = False
+                                    treeView1.SelectedNode = listNode
+                                Else
+                                    Return
+                                End If
+                            End Using
                         Else
                             ' With no rows and hasPerm not set, the stored mapping is deleted and
                             ' the method returns. ColumnDataStore.Save is called on this path.
@@ -166,10 +166,11 @@ Partial Public Class MappingSettingsForm
                             isUserPermMappingModified = False
                         End If
                     Case fieldOption
-                        ' On an empty grid the already loaded columnCreationOptions is cleared and
-                        ' saved. It is not recreated for selectedText first, and isModified is
-                        ' left set.
+                        ' On an empty grid the named mapping's columnCreationOptions is cleared and saved,
+                        ' and isModified is left set.
                         If UserMappingGrid.Rows.Count = 0 AndAlso Not hasPerm Then
+                            columnCreationOptions = Pelvera.XPlica.ColumnCreationOptionsmanager.Create(selectedText)
+                            columnCreationOptions.ResetMapping(selectedText)
                             columnCreationOptions.columnOption.columns.Clear()
                             MessageBox.Show(Strings2.NoColumnOptionsMessage(), Strings2.ColumnOptionsTitle(), MessageBoxButtons.OK, MessageBoxIcon.Information)
                             columnCreationOptions.Save()
