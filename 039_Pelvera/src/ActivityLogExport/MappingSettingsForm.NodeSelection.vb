@@ -117,9 +117,10 @@ Namespace ActivityLogExport
                         Case PermissionNodeIndex 'Permission Node
                             ShowTabPage(10)
                             ' These checks read the tree's selected node through SelectedNodeText,
-                            ' not e.Node. On the Default node the list panel stays disabled.
+                            ' not e.Node. On the Default node the list and button panels are disabled.
                             If String.Equals(SelectedNodeText, Strings2.SETTINGS_Default_Node(), StringComparison.InvariantCultureIgnoreCase) Then
                                 ListPanel.Enabled = False
+                                ButtonPanel.Enabled = False
                             Else
                                 ButtonPanel.Enabled = True
 
@@ -184,6 +185,8 @@ Namespace ActivityLogExport
                                 EditColumnRowButton.Enabled = False
                                 DeleteColumnRowButton.Enabled = False
                                 ExportColumnRowsButton.Enabled = False
+                                ClearColumnRowsButton.Enabled = False
+                                ColumnRowsGrid.Enabled = False
                             End If
                             AddColumnRowButton.Text = Strings2.SETTINGS_Add_Attribute_Button_Text()
                             AddColumnRowButton.Focus()
