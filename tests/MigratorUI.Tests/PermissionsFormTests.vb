@@ -75,6 +75,50 @@ Public Class PermissionsFormTests
         Assert.StartsWith("LEGACY", reloaded.PermissionsMapping.DomainsList(1).Source)
     End Sub
 
+    ' The lookup page of the same window: after an editable lookup template, the read-only default one leaves its
+    ' source button and destination grid disabled.
+    <Fact>
+    Public Sub ReadOnlyLookupTemplateAfterAnEditableOneDisablesItsSourceButtonAndGrid()
+        Dim enabled As New List(Of Boolean)
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogReports.PermissionsForm = Application.OpenForms.OfType(Of ActivityLogReports.PermissionsForm)().SingleOrDefault()
+                                         If window Is Nothing Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.treeView.Nodes(4).Nodes.Add("Contoso lookups", "Contoso lookups")
+                                             window.treeView.Nodes(4).Nodes.Add(ExportTemplateWizard.ReportStrings.cvm, ExportTemplateWizard.ReportStrings.cvm)
+                                             window.treeView.SelectedNode = window.treeView.Nodes(4).Nodes(0)
+                                             window.treeView.SelectedNode = window.treeView.Nodes(4).Nodes(1)
+                                             enabled.Add(window.btnSrc.Enabled)
+                                             enabled.Add(window.DtGridDestColumns.Enabled)
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        ' The close's save questions are answered No.
+        Dim messageTimer As New Timer With {.Interval = 100}
+        AddHandler messageTimer.Tick, Sub()
+                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                              Dim no As Button = AllControls(open).OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.No OrElse b.Text.Replace("&", "") = "No")
+                                              If no Is Nothing Then open.Close() Else no.PerformClick()
+                                          Next
+                                      End Sub
+        Dim settings As New TaskSettings()
+        Using page As New ExportTemplateWizard.TemplateSettingsPage("Templates", settings)
+            page.Navigator = New ExportWizardTests.ExportTaskHost(settings)
+            page.Load()
+            windowTimer.Start()
+            messageTimer.Start()
+            page.ManageTemplatesButton.PerformClick()
+            messageTimer.Stop()
+        End Using
+        windowTimer.Dispose()
+        messageTimer.Dispose()
+
+        Assert.Equal({False, False}, enabled)
+    End Sub
+
     Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
