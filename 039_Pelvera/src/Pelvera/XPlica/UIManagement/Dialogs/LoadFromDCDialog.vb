@@ -143,6 +143,8 @@ Public Class LoadFromDCDialog
         Dim psearch As PrincipalSearchResult(Of System.DirectoryServices.AccountManagement.Principal) = Nothing
         Dim pgroupseachr As PrincipalSearcher = Nothing
         Dim groupsearch As PrincipalSearchResult(Of System.DirectoryServices.AccountManagement.Principal) = Nothing
+        Dim usersStart As Integer = _UsersList.Count
+        Dim groupsStart As Integer = _GroupList.Count
         Try
             Dim dnsRoot As String = String.Empty
             Dim netbiosName As String = ""
@@ -151,11 +153,15 @@ Public Class LoadFromDCDialog
                 context = New PrincipalContext(ContextType.Domain, dcName)
                 ' This is the DNS name of the domain served by dcName. GetNetbiosDomainName uses
                 ' it to build its search filter.
-                dnsRoot = Domain.GetDomain(New DirectoryContext(DirectoryContextType.DirectoryServer, dcName)).Name
+                Using dom As Domain = Domain.GetDomain(New DirectoryContext(DirectoryContextType.DirectoryServer, dcName))
+                    dnsRoot = dom.Name
+                End Using
                 netbiosName = GetNetbiosDomainName(dcName, "", "", dnsRoot)
             Else
                 context = New PrincipalContext(ContextType.Domain, dcName, Credential.UserName, Credential.Password)
-                dnsRoot = Domain.GetDomain(New DirectoryContext(DirectoryContextType.DirectoryServer, dcName, Credential.UserName, Credential.Password)).Name
+                Using dom As Domain = Domain.GetDomain(New DirectoryContext(DirectoryContextType.DirectoryServer, dcName, Credential.UserName, Credential.Password))
+                    dnsRoot = dom.Name
+                End Using
                 netbiosName = GetNetbiosDomainName(dcName, Credential.UserName, Credential.Password, dnsRoot)
             End If
             Dim up = New UserPrincipal(context)
@@ -191,8 +197,10 @@ Public Class LoadFromDCDialog
         Catch ex As Exception
             MessageBox.Show(ex.Message, "B1100124", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ErrorLog, "B1100124", ex.Message)
-            ' None keeps the dialog open for a retry. The lists are not cleared, so entries added
-            ' before the failure stay, and a retry appends to them.
+            ' None keeps the dialog open for a retry. Entries added by the failed attempt are
+            ' removed, so a retry does not append them again.
+            _UsersList.RemoveRange(usersStart, _UsersList.Count - usersStart)
+            _GroupList.RemoveRange(groupsStart, _GroupList.Count - groupsStart)
             DialogResult = System.Windows.Forms.DialogResult.None
         Finally
             If groupsearch IsNot Nothing Then groupsearch.Dispose()
