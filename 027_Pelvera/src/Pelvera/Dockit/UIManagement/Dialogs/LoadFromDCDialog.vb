@@ -186,6 +186,8 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Dim SourceUser As PrincipalSearchResult(Of Principal) = Nothing
             Dim groupSearch As PrincipalSearcher = Nothing
             Dim groups As PrincipalSearchResult(Of Principal) = Nothing
+            Dim usersStart As Integer = _UsersList.Count
+            Dim groupsStart As Integer = _groupList.Count
             Try
                 Dim NTFSAttributes As New NTFSAttributeReader
                 Dim PathBuilder As String = String.Empty
@@ -202,12 +204,16 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                     sourcePrincipalContext = New PrincipalContext(ContextType.Domain, dcName)
                     ' The domain's DNS name is passed on as dnsRoot to look up the matching
                     ' NetBIOS name.
-                    PathBuilder = ActiveDirectory.Domain.GetDomain(New ActiveDirectory.DirectoryContext(ActiveDirectory.DirectoryContextType.DirectoryServer, dcName)).Name
+                    Using dom As ActiveDirectory.Domain = ActiveDirectory.Domain.GetDomain(New ActiveDirectory.DirectoryContext(ActiveDirectory.DirectoryContextType.DirectoryServer, dcName))
+                        PathBuilder = dom.Name
+                    End Using
                     NetbiosDomainName = GetNetbiosDomainName(dcName, "", "", PathBuilder)
 
                 Else
                     sourcePrincipalContext = New PrincipalContext(ContextType.Domain, dcName, Credential.UserName, Credential.Password)
-                    PathBuilder = ActiveDirectory.Domain.GetDomain(New ActiveDirectory.DirectoryContext(ActiveDirectory.DirectoryContextType.DirectoryServer, dcName, Credential.UserName, Credential.Password)).Name
+                    Using dom As ActiveDirectory.Domain = ActiveDirectory.Domain.GetDomain(New ActiveDirectory.DirectoryContext(ActiveDirectory.DirectoryContextType.DirectoryServer, dcName, Credential.UserName, Credential.Password))
+                        PathBuilder = dom.Name
+                    End Using
                     NetbiosDomainName = GetNetbiosDomainName(dcName, Credential.UserName, Credential.Password, PathBuilder)
 
                 End If
@@ -257,7 +263,10 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
 
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(TextFactory.txt_620, TextFactory.txt_320, ex.Message)
                 ' Keeps the dialog open after a failure so the user can correct the controller or
-                ' profile and retry.
+                ' profile and retry. Entries added by the failed attempt are removed, so a retry
+                ' does not append them again.
+                _UsersList.RemoveRange(usersStart, _UsersList.Count - usersStart)
+                _groupList.RemoveRange(groupsStart, _groupList.Count - groupsStart)
                 DialogResult = DialogResult.None
             Finally
                 If groups IsNot Nothing Then groups.Dispose()
