@@ -52,6 +52,7 @@ Partial Public Class LoadFromFileDialog
             End If
             ShowProcessStatusDialog(New Object() {txtFileName.Text, sheetName}, "")
         Catch ex As Exception
+            DialogResult = DialogResult.None
             MessageBox.Show(ex.Message, Resources.ErrorMessage, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -129,6 +130,8 @@ Partial Public Class LoadFromFileDialog
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.DocumentTypeLogSource, Resources.ArgumentError, ex.Message)
+                DialogResult = DialogResult.None
+                MessageBox.Show(ex.Message, Resources.ErrorMessage, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         Catch ex As Exception
 
