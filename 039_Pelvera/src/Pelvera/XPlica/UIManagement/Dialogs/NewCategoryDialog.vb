@@ -215,7 +215,7 @@ Public Class NewCategoryDialog
         Try
             If cbNewColor.SelectedItem IsNot Nothing Then
                 If CType(cbNewColor.SelectedItem, ColorInfo).Name = ResourceMgr.LoadString("Other") Then
-                    Dim dlg As ColorDialog = New ColorDialog()
+                    Using dlg As ColorDialog = New ColorDialog()
 
                     If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                         Dim colorName As String = String.Empty
@@ -253,6 +253,7 @@ Public Class NewCategoryDialog
                         ' entry is not Other, so the picker does not reopen.
                         cbNewColor.SelectedIndex = 0
                     End If
+                    End Using
                 End If
 
             End If
