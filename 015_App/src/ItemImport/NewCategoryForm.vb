@@ -200,7 +200,7 @@ Public Class NewCategoryForm
             If Not cbNewColor.SelectedItem Is Nothing Then
                 Dim Item As NamedColor = cbNewColor.SelectedItem
                 If Item.Name = StringTable.DecodeAt96792Len28() Then
-                    Dim dlg As ColorDialog = New ColorDialog
+                    Using dlg As ColorDialog = New ColorDialog
                     If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         Dim newName As String = String.Empty
                         If dlg.Color.IsNamedColor Then
@@ -235,6 +235,7 @@ Public Class NewCategoryForm
                         ' the picker entry is never left selected.
                         cbNewColor.SelectedIndex = 0
                     End If
+                    End Using
                 End If
             End If
         Catch ex As Exception
