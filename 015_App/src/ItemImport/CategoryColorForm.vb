@@ -287,7 +287,7 @@ Public Class CategoryColorForm
                 Dim selCD As NamedColor = CType(cbColor.SelectedItem, NamedColor)
                 ' Picking the last item opens a ColorDialog instead of recoloring the row.
                 If selCD.Name = StringTable.DecodeAt96792Len28() Then
-                    Dim diag As ColorDialog = New ColorDialog()
+                    Using diag As ColorDialog = New ColorDialog()
                     If diag.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         Dim col As String = String.Empty
                         If diag.Color.IsNamedColor = True Then
@@ -333,6 +333,7 @@ Public Class CategoryColorForm
                             cbColor.SelectedIndex = 0
                         End If
                     End If
+                    End Using
                 Else
                     ' This guard stops CategoriesGrid_SelectionChanged, which sets the combo to
                     ' the row's own color, from rebuilding a row that already has that color.
