@@ -242,7 +242,7 @@ Public Class NewColorDialog
 
                 If newCategoryColor.Name = TaskWizard.ResourceStrings.AddEditCategoryForm_ColorStringCustomColor() Then
                     'Show colorPicker
-                    Dim clr As ColorDialog = New ColorDialog()
+                    Using clr As ColorDialog = New ColorDialog()
 
                     ' Cancel falls back to Black, because leaving Custom selected would let OK
                     ' return its Color.Empty entry as NewColor.
@@ -288,6 +288,7 @@ Public Class NewColorDialog
                         'if Color is not selected by pressing the Cancel Button then set the default normal color
                         Me.cbNewColor.SelectedIndex = 0
                     End If
+                    End Using
                 End If
             End If
         Catch ex As Exception
