@@ -291,7 +291,7 @@ Public Class CategoryColorForm
                 Dim selectedColorInfo As RibbonLibrary.ColorInfo = CType(cbColor.SelectedItem, RibbonLibrary.ColorInfo)
                 If selectedColorInfo.Name = ResourceStrings.enp Then
                     'Show Color Dialog, Add it to the option
-                    Dim colordlg As ColorDialog = New ColorDialog()
+                    Using colordlg As ColorDialog = New ColorDialog()
                     If colordlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         Dim colorName As String = String.Empty
                         If colordlg.Color.IsNamedColor Then
@@ -338,6 +338,7 @@ Public Class CategoryColorForm
                             cbColor.SelectedIndex = 0
                         End If
                     End If
+                    End Using
                 Else
                     If CategoriesGrid.SelectedRows.Count > 0 Then
                         ' When SelectionChanged syncs the combo to the row's own color, this check
