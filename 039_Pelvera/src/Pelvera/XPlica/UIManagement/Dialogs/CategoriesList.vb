@@ -312,7 +312,7 @@ Public Class CategoriesList
                 'Displays More Colors dialog
                 If colorInfo.Name = STR_MoreColors Then
                     'More colors dialog
-                    Dim newColorDialog As New ColorDialog()
+                    Using newColorDialog As New ColorDialog()
                     If newColorDialog.ShowDialog(Me) = DialogResult.OK Then
                         Dim colorName As String = String.Empty
                         If newColorDialog.Color.IsNamedColor Then
@@ -357,6 +357,7 @@ Public Class CategoriesList
                             cbColor.SelectedIndex = 0
                         End If
                     End If
+                    End Using
 
                 ElseIf Not CategoriesGrid.SelectedRows.Count <= 0 Then
                     ' To update the color of selected category.
