@@ -458,7 +458,7 @@ Public Class FilterDialog
                 ' level. Across the four Add handlers, list passes it first, folder second, item
                 ' third and web last. The child dialog gets _ruleSettings itself, and the list box
                 ' below is rebuilt from it after OK.
-                Dim form As New MigrationFiltersDialog(_settings, _ruleSettings, False, False, False, True) With {
+                Using form As New MigrationFiltersDialog(_settings, _ruleSettings, False, False, False, True) With {
                 .Title = "AdvancedWebFiltersHeading",
                 .BannerText = "AdvancedWebFiltersMessage",
                 .FooterText = "AdvancedFooterDialogMessage"
@@ -492,13 +492,14 @@ Public Class FilterDialog
                     tbSiteQuery.Text = String.Empty
                     _ruleSettings.IsBasicFilter = False
                 End If
+                End Using
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("OverallFilters", "AdvancedWebFilterButton", ex.Message)
             End Try
         Else
             ' Basic mode. A new query clears all four advanced list boxes and sets IsBasicFilter
             ' at once, before Save runs.
-            Dim conditionDialog As New SiteFilterConditions(_ruleSettings)
+            Using conditionDialog As New SiteFilterConditions(_ruleSettings)
             If conditionDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 tbSiteQuery.Visible = True
                 WebConditionListBox.Visible = False
@@ -509,6 +510,7 @@ Public Class FilterDialog
                 ItemConditionListBox.Items.Clear()
                 _ruleSettings.IsBasicFilter = True
             End If
+            End Using
         End If
 
     End Sub
@@ -517,7 +519,7 @@ Public Class FilterDialog
     Private Sub ListRuleButton_Click(sender As Object, e As System.EventArgs) Handles ListRuleButton.Click
         If btnAdvanced.Checked = True Then
             Try
-                Dim form As New MigrationFiltersDialog(_settings, _ruleSettings, True, False, False, False) With {
+                Using form As New MigrationFiltersDialog(_settings, _ruleSettings, True, False, False, False) With {
                 .Title = "AdvancedListFiltersHeading",
                 .BannerText = "AdvancedListFiltersMessage",
                 .FooterText = "AdvancedFooterDialogMessage"
@@ -546,11 +548,12 @@ Public Class FilterDialog
                     tbSiteQuery.Text = String.Empty
                     _ruleSettings.IsBasicFilter = False
                 End If
+                End Using
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("OverallFilters", "AdvancedListFilterButton", ex.Message)
             End Try
         Else
-            Dim conditionDialog As New ListFilterConditionDialog(_ruleSettings)
+            Using conditionDialog As New ListFilterConditionDialog(_ruleSettings)
             If conditionDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 tbListQuery.Visible = True
                 ListConditionListBox.Visible = False
@@ -561,6 +564,7 @@ Public Class FilterDialog
                 ItemConditionListBox.Items.Clear()
                 _ruleSettings.IsBasicFilter = True
             End If
+            End Using
         End If
 
     End Sub
@@ -568,7 +572,7 @@ Public Class FilterDialog
     Private Sub FolderRuleButton_Click(sender As Object, e As System.EventArgs) Handles FolderRuleButton.Click
         If btnAdvanced.Checked = True Then
             Try
-                Dim form As New MigrationFiltersDialog(_settings, _ruleSettings, False, True, False, False) With {
+                Using form As New MigrationFiltersDialog(_settings, _ruleSettings, False, True, False, False) With {
                 .Title = "AdvancedFolderFiltersHeading",
                 .BannerText = "AdvancedFolderFiltersMessage",
                 .FooterText = "AdvancedFooterDialogMessage"
@@ -598,13 +602,14 @@ Public Class FilterDialog
                     tbSiteQuery.Text = String.Empty
                     _ruleSettings.IsBasicFilter = False
                 End If
+                End Using
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("OverallFilters", "AdvancedFolderFilterButton", ex.Message)
             End Try
         Else
             ' True here and False in ItemRuleButton_Click is the only argument that differs
             ' between the folder and item basic dialogs.
-            Dim conditionDialog As New BuildFilterConditionDialog(True, _ruleSettings)
+            Using conditionDialog As New BuildFilterConditionDialog(True, _ruleSettings)
             If conditionDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 tbFolderQuery.Visible = True
                 FolderConditionListBox.Visible = False
@@ -615,13 +620,14 @@ Public Class FilterDialog
                 ItemConditionListBox.Items.Clear()
                 _ruleSettings.IsBasicFilter = True
             End If
+            End Using
         End If
 
     End Sub
     Private Sub ItemRuleButton_Click(sender As Object, e As System.EventArgs) Handles ItemRuleButton.Click
         If btnAdvanced.Checked = True Then
             Try
-                Dim form As New MigrationFiltersDialog(_settings, _ruleSettings, False, False, True, False) With {
+                Using form As New MigrationFiltersDialog(_settings, _ruleSettings, False, False, True, False) With {
                 .Title = "AdvancedItemFiltersHeading",
                 .BannerText = "AdvancedItemFiltersMessage",
                 .FooterText = "AdvancedFooterDialogMessage"
@@ -652,11 +658,12 @@ Public Class FilterDialog
                     tbSiteQuery.Text = String.Empty
                     _ruleSettings.IsBasicFilter = False
                 End If
+                End Using
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("OverallFilters", "AdvancedItemFilterButton", ex.Message)
             End Try
         Else
-            Dim conditionDialog As New BuildFilterConditionDialog(False, _ruleSettings)
+            Using conditionDialog As New BuildFilterConditionDialog(False, _ruleSettings)
             If conditionDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 tbItemQuery.Visible = True
                 ItemConditionListBox.Visible = False
@@ -667,6 +674,7 @@ Public Class FilterDialog
                 ItemConditionListBox.Items.Clear()
                 _ruleSettings.IsBasicFilter = True
             End If
+            End Using
         End If
 
     End Sub
