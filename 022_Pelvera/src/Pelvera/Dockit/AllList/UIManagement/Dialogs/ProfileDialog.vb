@@ -56,8 +56,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
                     End If
 
                 Catch ex As Exception
-                    ' The user sees no message for an exception; it is only logged.
+                    ' The exception is logged and the user is shown its message.
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ProfileDialog", Integratables.ProfileOperation, ex.Message)
+                    MessageBox.Show(ex.Message, Integratables.NewProfile, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End Sub
