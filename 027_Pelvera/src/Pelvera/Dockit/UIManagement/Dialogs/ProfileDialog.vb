@@ -63,8 +63,9 @@ Public Class ProfileDialog
                     MessageBox.Show(My.Resources.ProfileAlreadyExists1 & _userName & My.Resources.ProfileAlreadyExists2, My.Resources.ProfileScheduleText, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             Catch ex As Exception
-                ' Failures are only logged: no message is shown and the dialog stays open.
+                ' Failures are logged and shown; the dialog stays open.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.ProfileDialog, My.Resources.AddProfileFunction, ex.Message)
+                MessageBox.Show(ex.Message, My.Resources.ProfileScheduleText, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 
