@@ -163,12 +163,13 @@ Public Class SelectItemsDialog
 
 
     ''' <summary>
-    ''' Clearing the dirty flags means a reused dialog keeps its loaded trees on the next Shown,
-    ''' unless the caller sets IsSourceDirty or IsTargetDirty again.
+    ''' Setting the dirty flags means a reused dialog reloads both trees on the next Shown, since
+    ''' FormClosing empties them.
     ''' </summary>
     Private Sub SelectItemsDialog_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        _isSourceDirty = False
-        _isTargetDirty = False
+        _isSourceDirty = True
+        _isTargetDirty = True
+        isCancelClicked = False
         _canEnumerateNodes = False
 
     End Sub
@@ -775,10 +776,11 @@ Public Class SelectItemsDialog
 
                                         If _destinationWeb Is Nothing = False AndAlso _destinationWeb.IsNintexWebBrowser = True Then
                                             Dim getAdminCenterURL As AdminCenterURL = New AdminCenterURL
-                                            ' Any result other than None copies the entered URL.
-                                            If getAdminCenterURL.ShowDialog(Me) <> System.Windows.Forms.DialogResult.None Then
+                                            ' Only an OK result copies the entered URL.
+                                            If getAdminCenterURL.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                                                 strTraversal = getAdminCenterURL.URL
                                             End If
+                                            getAdminCenterURL.Dispose()
 
                                         End If
                                         Select Case traversal
@@ -1003,7 +1005,7 @@ Public Class SelectItemsDialog
     ''' </summary>
     Private Sub RemoveListFromReferenceSettings(ByVal url As String)
         Try
-            Dim rows() As DataRow = _taskSettings.ExportItems.ContentTable.Select(ResourceUtils.GetString("strsourcelistUrl") + url + ResourceUtils.GetString("sbrace"))
+            Dim rows() As DataRow = _taskSettings.ExportItems.ContentTable.Select(ResourceUtils.GetString("strsourcelistUrl") + url.Replace("'", "''") + ResourceUtils.GetString("sbrace"))
             If rows.Length = 0 Then
                 _taskSettings.ReferenceSettings.Remove(url)
             End If
@@ -1053,10 +1055,14 @@ Public Class SelectItemsDialog
                 End Try
 
 
+                If _webTemplateType Is Nothing Then
+                    _inventoryText = String.Empty
+                Else
                 _webTemplateType.CountItems(processStatusUpdater, _traversalOption, IIf(_taskSettings.WebPageOption.MasterPageOption = WebPageOptions.MasterPageOptions.Export, True, False), IIf(_taskSettings.WebPageOption.ThemeOption = WebPageOptions.ThemeOptions.Export, True, False))
 
                 ' The placeholder order is content count, list count, then file count.
                 _inventoryText = String.Format(ResourceUtils.GetString("FoundsInventoryItemsLists", True), _webTemplateType.ContentCount, _webTemplateType.ItemListCount, _webTemplateType.VSFileCount)
+                End If
 
             Case ResourceUtils.GetString("AddListItemsToMigrate", True)
                 If e.ProcessStartInfo.GetType() Is GetType(SPWebDirectory) Then
@@ -1100,10 +1106,13 @@ Public Class SelectItemsDialog
                 If Not _taskSettings.ReferenceSettings.ContentTable Is Nothing Then
                     _taskSettings.ReferenceSettings.ContentTable.AcceptChanges()
                 End If
-            ' Cancel runs this: ExportItems returns to its last accepted state.
+            ' Cancel runs this: ExportItems and the references return to their last accepted state.
             Case ResourceUtils.GetString("RemoveSelectedItem", True)
                 processStatusUpdater.OnProcessStatusUpdate(ResourceUtils.GetString("RemoveSelectedProcess", True))
                 _taskSettings.ExportItems.ContentTable.RejectChanges()
+                If Not _taskSettings.ReferenceSettings.ContentTable Is Nothing Then
+                    _taskSettings.ReferenceSettings.ContentTable.RejectChanges()
+                End If
 
             Case "Remove"
                 RemoveSelectedItemsFromMigrate()
@@ -1193,6 +1202,11 @@ Public Class SelectItemsDialog
     Private Sub SelectItemsDialog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim isOkayToClose As Boolean = False
 
+        ' A close by any way other than OK (the close box, for example) is a cancel.
+        If isCancelClicked = False AndAlso Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+            Cancel_Button_Click(Cancel_Button, EventArgs.Empty)
+        End If
+
         If isCancelClicked = False Then
             If (siteandTemplatePair.Count <= 0) Then
                 isOkayToClose = True
@@ -1213,9 +1227,11 @@ Public Class SelectItemsDialog
             End If
         End If
 
-        ' These deletes run on every close attempt, including one cancelled above.
-        Me.SourceTreeView.DeleteAllNodes()
-        Me.DestinationTreeView.DeleteAllNodes()
+        ' These deletes run only when the close goes ahead.
+        If Not e.Cancel Then
+            Me.SourceTreeView.DeleteAllNodes()
+            Me.DestinationTreeView.DeleteAllNodes()
+        End If
     End Sub
 
     ''' <summary>
