@@ -82,6 +82,19 @@ Public Class MigratorItemsPageTests
         Assert.Equal(True, applyAllStored)
     End Sub
 
+    ' The filter dialog's list rule, in basic mode, on a row whose list rules the advanced filters saved: the list filter
+    ' dialog offers one empty row, and OK closes it.
+    <Fact>
+    Public Sub ListFilterDialogTakesOkOnRulesSavedByTheAdvancedFilters()
+        Dim rules As New Pelvera.TorbeNo.Exporting.Model.RulePair() With {.IsBasicFilter = False}
+        rules.ListMetadataRules.Add(New Pelvera.XPlica.Exporting.Model.MigrationRules("Title = 'Contracts'", "<Eq />"))
+        Using dialog As New Pelvera.XPlica.UIManagement.Dialogs.ListFilterConditionDialog(rules)
+            dialog.Show()
+            CType(dialog.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Pelvera.Windows.Application.Logging.ErrorLog.CloseErrorLogWriter(Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter)
         For Each variable As String In New String() {"PELVERA_DATA_ROOT", "PELVERA_SCHEDULER_STORE"}
