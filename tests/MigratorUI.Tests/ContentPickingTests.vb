@@ -81,12 +81,14 @@ Public Class ContentPickingTests
     Private ReadOnly _destinationNodes As New List(Of String)
     Private _dialogResult As DialogResult = DialogResult.None
     Private _failure As Exception
+    Private _itemsLeft As Integer = -1
 
     ''' <summary>
     ''' Works the modal item selection dialog once it is open (from a timer of the same message loop): Shown loads the
-    ''' source tree, then the destination tree, each under a status dialog; then the user opens each site's node, and OK.
+    ''' source tree, then the destination tree, each under a status dialog; then the user opens each site's node, and OK
+    ''' (or, with closeBox, adds an item to the task and closes the window by its close box).
     ''' </summary>
-    Private Function SelectionDialogUser() As Timer
+    Private Function SelectionDialogUser(Optional ByVal closeBox As Boolean = False) As Timer
         Dim dialogTimer As New Timer With {.Interval = 200}
         Dim until As DateTime = DateTime.Now.AddSeconds(60)
         AddHandler dialogTimer.Tick, Sub()
@@ -105,7 +107,14 @@ Public Class ContentPickingTests
                                              WaitFor(Function() NodeTexts(sourceTree.Nodes).Contains("Contracts") AndAlso NodeTexts(destinationTree.Nodes).Contains("Archive"))
                                              _sourceNodes.AddRange(NodeTexts(sourceTree.Nodes))
                                              _destinationNodes.AddRange(NodeTexts(destinationTree.Nodes))
-                                             DirectCast(dialog.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                                             If closeBox Then
+                                                 Dim items As Pelvera.XPlica.Exporting.Model.ExportItemsDataFile = dialog.Tasksettings.ExportItems
+                                                 items.Add(_sourceUrl & "/Contracts", _destinationUrl & "/Archive", "Contracts", _sourceUrl & "/Contracts", "File", """""", Pelvera.SharePoint.Remoting.UI.SPTreeNodeType.DocumentLibrary, False, False, False, "SelectedItems", 1, "", False, "", "", "", "", False, False, "", "", "")
+                                                 dialog.Close()
+                                                 _itemsLeft = items.ContentTable.Select().Length
+                                             Else
+                                                 DirectCast(dialog.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                                             End If
                                              _dialogResult = dialog.DialogResult
                                          Catch ex As Exception
                                              _failure = ex
@@ -128,7 +137,24 @@ Public Class ContentPickingTests
     ' and its library, its destination tree the destination site's; OK closes it.
     <Fact>
     Public Sub ItemsPageLinkShowsTheSourceAndDestinationSitesContent()
-        Dim dialogTimer As Timer = SelectionDialogUser()
+        OpenSelectionDialog(SelectionDialogUser(), "PickJob5")
+
+        AssertBothSitesContentShownAndAccepted()
+    End Sub
+
+    ' An item added in the selection dialog, then its window closed by the close box: the close is a cancel, and the
+    ' task keeps no new item.
+    <Fact>
+    Public Sub SelectionDialogClosedByItsCloseBoxKeepsNoNewItem()
+        OpenSelectionDialog(SelectionDialogUser(closeBox:=True), "PickJob5Close")
+
+        Assert.Null(_failure)
+        Assert.NotEqual(DialogResult.OK, _dialogResult)
+        Assert.Equal(0, _itemsLeft)
+    End Sub
+
+    ''' <summary>The start, the items page of the task's wizard on the two sites, and its link (the dialog worked by dialogTimer).</summary>
+    Private Sub OpenSelectionDialog(ByVal dialogTimer As Timer, ByVal task As String)
         Dim wizardTimer As New Timer With {.Interval = 200}
         AddHandler wizardTimer.Tick, Sub()
                                          wizardTimer.Stop()
@@ -151,11 +177,9 @@ Public Class ContentPickingTests
                                          End Try
                                      End Sub
         wizardTimer.Start()
-        ListUpdater.Startup.Run({"migrate", "PickJob5", "Default"})
+        ListUpdater.Startup.Run({"migrate", task, "Default"})
         wizardTimer.Dispose()
         dialogTimer.Dispose()
-
-        AssertBothSitesContentShownAndAccepted()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
