@@ -129,6 +129,7 @@ Public Class MetadataSourcePage : Implements WizardFramework.IWizardPage
         Dim helpDialog As New App.Levels.HelpDialog()
 
         helpDialog.ShowDialog(Me)
+        helpDialog.Dispose()
         LoadCredentialLists()
 
         IsDirty = True
