@@ -472,6 +472,7 @@ Public Class DestinationSitePage
         Dim ModifyCredentials As New App.Levels.HelpDialog
 
         ModifyCredentials.ShowDialog(Me)
+        ModifyCredentials.Dispose()
 
         ' The list is reloaded after the dialog closes so it matches the credential store.
         LoadUserNames()
