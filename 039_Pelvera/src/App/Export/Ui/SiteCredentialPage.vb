@@ -481,6 +481,7 @@ Partial Public Class SiteCredentialPage
     Private Sub BrowseUsersButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseUsersButton.Click
         Dim dialog As New App.Levels.HelpDialog()
         dialog.ShowDialog(Me)
+        dialog.Dispose()
         ' The list is reloaded after the dialog closes, so it shows what the credential store now
         ' holds.
         LoadUserNames()
