@@ -215,6 +215,7 @@ Friend Class SiteCredentialsPage
     Private Sub SourceBrowseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceBrowseButton.Click
         Dim UserCredentialDialog As MetadataViewer.ProfileManagerForm = New MetadataViewer.ProfileManagerForm
         UserCredentialDialog.ShowDialog(Me)
+        UserCredentialDialog.Dispose()
         ' The profile manager may add or remove accounts, so both lists are reloaded after it
         ' closes.
         PopulateUserLists()
@@ -224,6 +225,7 @@ Friend Class SiteCredentialsPage
     Private Sub DestinationBrowseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationBrowseButton.Click
         Dim UserCredentialDialog As MetadataViewer.ProfileManagerForm = New MetadataViewer.ProfileManagerForm
         UserCredentialDialog.ShowDialog(Me)
+        UserCredentialDialog.Dispose()
         PopulateUserLists()
         IsDirty = True
     End Sub
