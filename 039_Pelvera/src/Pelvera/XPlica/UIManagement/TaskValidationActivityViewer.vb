@@ -1549,7 +1549,7 @@ Namespace Pelvera.XPlica.UIManagement
 
                     ' Only TaskErrorSaveHandler takes this branch. Its OnBeginPage creates a sheet
                     ' and takes up to 65535 rows off TotalRowCount, so the outer loop below runs
-                    ' once per sheet. It stops when the count is used up or a read fails.
+                    ' once per sheet. It stops when the count is used up, a read fails or the user cancels.
                     If TypeOf (loader) Is TaskErrorSaveHandler Then
                         'List Log
                         While (loader.TotalRowCount > 0 And bFilteredResultsBeingRead)
@@ -1576,6 +1576,7 @@ Namespace Pelvera.XPlica.UIManagement
                                     pagedLogReaderRows += 1
                                     Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt((pagedLogReaderRows / filteredRowCount) * 100))
                                     If Me.processStatusUpdater.IsCancelRequested Then
+                                        bFilteredResultsBeingRead = False
                                         Exit While
                                     End If
                                 End While 'pagedLogReaderRows < filterRowCount
@@ -1734,6 +1735,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 pagedLogReaderRows += 1
                                 Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt((pagedLogReaderRows / filteredRowCount) * 100))
                                 If Me.processStatusUpdater.IsCancelRequested Then
+                                    bFilteredResultsBeingRead = False
                                     Exit While
                                 End If
                             End While 'pagedLogReaderRows < filterRowCount
@@ -1833,7 +1835,7 @@ Namespace Pelvera.XPlica.UIManagement
                 Me.processStatusUpdater.CanCancel = True
 
                 ' Paged exactly like the ignored-files loop: one sheet per pass until
-                ' TotalRowCount is used up or a read fails.
+                ' TotalRowCount is used up, a read fails or the user cancels.
                 If bFilteredResultsBeingRead And filteredRowCount > 0 And Not drFilteredResult Is Nothing Then
 
                     'List Log
@@ -1859,6 +1861,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 pagedLogReaderRows += 1
                                 Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt((pagedLogReaderRows / filteredRowCount) * 100))
                                 If Me.processStatusUpdater.IsCancelRequested Then
+                                    bFilteredResultsBeingRead = False
                                     Exit While
                                 End If
                             End While 'pagedLogReaderRows < filterRowCount
