@@ -2998,13 +2998,13 @@ Namespace Pelvera.XPlica.UIManagement
             Protected Overridable Sub Dispose(ByVal disposing As Boolean)
                 If Not Me.disposedValue Then
                     If disposing Then
-                        If Not connection Is Nothing Then
-                            If Not connection.State = ConnectionState.Closed Then
-                                connection.Close()
+                        If Not xlsConnection Is Nothing Then
+                            If Not xlsConnection.State = ConnectionState.Closed Then
+                                xlsConnection.Close()
                             End If
 
-                            connection.Dispose()
-                            connection = Nothing
+                            xlsConnection.Dispose()
+                            xlsConnection = Nothing
                         End If
                         If Not activityFileResultAdapter Is Nothing Then
                             activityFileResultAdapter.Dispose()
