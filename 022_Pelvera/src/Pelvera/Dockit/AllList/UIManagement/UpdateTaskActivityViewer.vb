@@ -3402,12 +3402,12 @@ Namespace Pelvera.Dockit.AllList.UIManagement
             Protected Overridable Sub Dispose(ByVal disposing As Boolean)
                 If Not Me.disposedValue Then
                     If disposing Then
-                        If connection IsNot Nothing Then
-                            If connection.State <> ConnectionState.Closed Then
-                                connection.Close()
+                        If xlsConnection IsNot Nothing Then
+                            If xlsConnection.State <> ConnectionState.Closed Then
+                                xlsConnection.Close()
                             End If
-                            connection.Dispose()
-                            connection = Nothing
+                            xlsConnection.Dispose()
+                            xlsConnection = Nothing
                         End If
                         If activityFileResultAdapter IsNot Nothing Then
                             activityFileResultAdapter.Dispose()
