@@ -447,6 +447,7 @@ Namespace Pelvera.XPlica.UIManagement
                 ' ResolutionTipsNotFoundMessage.
                 If Not strmResolutionTipFile Is Nothing Then
                     browser.DocumentStream = strmResolutionTipFile
+                    strmResolutionTipFile = Nothing
                     browser.Refresh()
                 Else
                     browser.DocumentText = ComponentBaseName.ResolutionTipsNotFoundMessage
@@ -455,7 +456,7 @@ Namespace Pelvera.XPlica.UIManagement
                 browser.DocumentText = ComponentBaseName.ResolutionTipsNotFoundMessagePrefix & ex.Message & ComponentBaseName.ResolutionTipsNotFoundMessageSuffix
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ComponentBaseName.Error, ComponentBaseName.PopulateHTMLBrowserException, ex)
             Finally
-                ' The resource stream is closed here whether the load succeeded or not.
+                ' The resource stream is closed here unless it was handed to the browser.
                 If Not strmResolutionTipFile Is Nothing Then
                     strmResolutionTipFile.Close()
                     strmResolutionTipFile.Dispose()
