@@ -178,7 +178,7 @@ Partial Public Class TaskActivityViewer
                             fieldRows = associatedFieldDataTable.Select(S887 & Pelvera.Windows.Application.Text.StringFormat.Quotes(index), S22003)
                             If fieldRows.LongLength > 0 Then
                                 loader.AddRow(New Object() {S5701, S23306}, True, False, False, "")
-                                loader.AddRow(New Object() {"", S5702, S5702, S683}, True, False, False, "")
+                                loader.AddRow(New Object() {"", S5702, S23306, S683}, True, False, False, "")
                                 Dim IsRequired As Boolean = False
                                 Dim sourceType As SourceType = SourceType.Field
                                 Dim name As String
@@ -195,7 +195,7 @@ Partial Public Class TaskActivityViewer
                                         ' When the field is required, S2543 is added after the
                                         ' destination name.
                                         loader.AddRow(New Object() {"", _
-                                                       fieldRow.SourceColumnName & S11313 & fieldRow.SourceColumnType & S687, _
+                                                       fieldRow.SourceColumnName & S11313 & fieldRow.SourceColumnType & S132, _
                                                        name & IIf(IsRequired, S2543, ""), _
                                                        IIf(sourceType = Pelvera.XPlica.Exporting.ProcessManagement.SourceType.Field, S22002, S148)}, False, False, False, "")
                                     Catch ex As Exception
