@@ -217,7 +217,7 @@ Namespace ActivityLogExport
 
                                 If selectedColumn.Length > 0 Then
                                     activityLogWriter.AddRow(New Object() {Strings2.his(), Strings2.hit()}, True, False, False)
-                                    activityLogWriter.AddRow(New Object() {"", Strings2.hiu(), Strings2.hiu(), Strings2.hip()}, True, False, False)
+                                    activityLogWriter.AddRow(New Object() {"", Strings2.hiu(), Strings2.hit(), Strings2.hip()}, True, False, False)
 
                                     isReqHeaderWritten = True
                                     Dim isFReqd As Boolean = False
@@ -237,7 +237,7 @@ Namespace ActivityLogExport
                                             ' Required fields get the Strings2.ess() suffix.
                                             ' SourceType Property maps to one label, and every
                                             ' other source type maps to the other.
-                                            activityLogWriter.AddRow(New Object() {"", libraryColumnDr.SourceColumnName & Strings2.hiv() & libraryColumnDr.SourceColumnType & Strings2.eno(), libColumnName & IIf(isFReqd, Strings2.ess(), ""), IIf((srcType = SourceType.[Property]), Strings2.fho(), Strings2.fmz())}, False, False, False)
+                                            activityLogWriter.AddRow(New Object() {"", libraryColumnDr.SourceColumnName & Strings2.hiv() & libraryColumnDr.SourceColumnType & Strings2.esp(), libColumnName & IIf(isFReqd, Strings2.ess(), ""), IIf((srcType = SourceType.[Property]), Strings2.fho(), Strings2.fmz())}, False, False, False)
                                         Catch ex As System.Exception
                                             Call Logging.LogManager.GetLogger().WriteToLog(Strings2.hfp(), Strings2.hhw(), ex.Message)
 
