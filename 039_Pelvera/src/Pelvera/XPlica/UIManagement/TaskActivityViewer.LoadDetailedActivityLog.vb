@@ -46,9 +46,9 @@ Namespace Pelvera.XPlica.UIManagement
         commandActivityLog.Connection = activityConn
 
         commandActivityLog.CommandText = SelectCountFromActivityForActivityOutcomeEqualsErrors
-        ' The first count is kept as parentActivityID. It becomes the loader's TotalRowCount and
-        ' the row cap for the single-pass path. When it is zero, only the placeholder row is
-        ' added.
+        ' parentActivityID ends up as the sum of the counts for the shown outcomes. It becomes the
+        ' loader's TotalRowCount and the row cap for the single-pass path. When it is zero, only
+        ' the placeholder row is added.
         parentActivityID = Convert.ToInt64(commandActivityLog.ExecuteScalar)
 
         commandActivityLog.CommandText = SelectCountFromActivityForActivityOutcomeEqualsErrorsForChildActivities
@@ -62,6 +62,8 @@ Namespace Pelvera.XPlica.UIManagement
 
         commandActivityLog.CommandText = SelectCountFromActivityForActivityOutcomeEqualsSuccess
         Dim successItems As Long = Convert.ToInt64(commandActivityLog.ExecuteScalar)
+
+        parentActivityID = If(showErrorItems, parentActivityID, 0L) + If(showWarningItems, warningItems, 0L) + If(showIgnoredItems, ignoredItems, 0L) + If(showSuccessItems, successItems, 0L)
 
         _detailedErrorActivityFilterToolStripButton.Text = errorItems & ErrorItemsValue
         _detailedIgnoredActivityFilterToolStripButton.Text = ignoredItems & IgnoredItemsValue
@@ -97,9 +99,9 @@ Namespace Pelvera.XPlica.UIManagement
           successItemsQuery = ""
         End If
 
-        ' Each enabled filter is appended with " or ". Disabled filters are left empty and
-        ' skipped, so no dangling " or " is added.
-        Dim strQuery As String = "select * from Activity where ActivityID<> 0 "
+        ' Each enabled filter is appended with " or " inside the bracket. Disabled filters are left
+        ' empty and skipped, so with none enabled no row matches.
+        Dim strQuery As String = "select * from Activity where ActivityID<> 0 and (1=0 "
 
         If Not String.IsNullOrEmpty(warningItemsQuery) Then
           strQuery &= " or " & warningItemsQuery
@@ -116,6 +118,8 @@ Namespace Pelvera.XPlica.UIManagement
         If Not String.IsNullOrEmpty(successItemsQuery) Then
           strQuery &= " or " & successItemsQuery
         End If
+
+        strQuery &= ")"
 
         cmdLoadActivity = New OleDbCommand(strQuery, activityConn)
         readerLoadActivity = cmdLoadActivity.ExecuteReader
