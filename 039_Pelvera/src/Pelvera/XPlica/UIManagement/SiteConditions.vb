@@ -146,7 +146,7 @@ Public Class SiteConditions
         cboConnector.Name = lblTitleConnector & counter
         txtSiteValue.Name = lblTitleValue & counter
         btnUpdater.Name = lblTitleAddUpdate & counter
-        cboConnector.Name = lblItemURL & counter
+        cboListType.Name = lblTitleCboSiteType & counter
         ' Only the field and operator combos react to changes; the button either commits or
         ' removes its row.
         AddHandler cboProperty.SelectedIndexChanged, AddressOf OnSelectionChanged
@@ -347,6 +347,7 @@ Public Class SiteConditions
                 ' Count is 1-based, so index - 1 is the removed row's former position in
                 ' controlList.
                 Dim index As Integer = conditionCollection.First.Count
+                Dim removedRow As SiteFilterInfo = conditionCollection.First
                 controlList.Remove(conditionCollection.First)
 
                 ' Removing from the button downward keeps the lower indices valid. Removing upward
@@ -359,6 +360,12 @@ Public Class SiteConditions
                 ControlPanel.Controls.RemoveAt(currentIndex - 3)
                 ControlPanel.Controls.RemoveAt(currentIndex - 4)
                 ControlPanel.Controls.RemoveAt(currentIndex - 5)
+                removedRow.PropertyValue.Dispose()
+                removedRow.OperatorValue.Dispose()
+                removedRow.ConstantValue.Dispose()
+                removedRow.SiteType.Dispose()
+                removedRow.ConnectorValue.Dispose()
+                removedRow.UpdaterValue.Dispose()
 
                 'For next items ComboBox properties name need to renamed
                 For j As Integer = index - 1 To controlList.Count - 1
@@ -412,15 +419,10 @@ Public Class SiteConditions
         AddRow()
     End Sub
     ''' <summary>
-    ''' Rebuilds all rules from the dialog. Both flags are set on every OK press, before any check
-    ''' runs.
+    ''' Rebuilds all rules from the dialog. Both flags are set on an OK press that passes the
+    ''' checks.
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK_Button.Click
-        ' The saved rules are cleared before validation, so a failed check leaves WebMetadataRules
-        ' empty until OK succeeds. Cancel leaves them unchanged.
-        _taskSettings.WebMetadataRules.Clear()
-        _taskSettings.WebRuleSettings.ApplyMigrationCondition = True
-        _taskSettings.WebRuleSettings.MigrateIfRuleSatisfied = True
         Dim blnValid As Boolean = True
         ' With no committed rows and an empty trailing row, the rules stay cleared and Query keeps
         ' its previous value.
@@ -451,6 +453,11 @@ Public Class SiteConditions
                 End If
             End If
             If blnValid Then
+                ' The saved rules are cleared only after validation, so a failed check leaves them
+                ' as they were.
+                _taskSettings.WebMetadataRules.Clear()
+                _taskSettings.WebRuleSettings.ApplyMigrationCondition = True
+                _taskSettings.WebRuleSettings.MigrateIfRuleSatisfied = True
                 If controlList.Count > 0 Then
                     ' The trailing row starts right after the committed rows. For example, with 2
                     ' committed rows it occupies Controls 12 through 17.
@@ -497,6 +504,10 @@ Public Class SiteConditions
                     _camlQuery = String.Empty
                 End If
             End If
+        Else
+            _taskSettings.WebMetadataRules.Clear()
+            _taskSettings.WebRuleSettings.ApplyMigrationCondition = True
+            _taskSettings.WebRuleSettings.MigrateIfRuleSatisfied = True
         End If
         If blnValid Then
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -528,7 +539,13 @@ Public Class SiteConditions
             End If
         End If
         controlList.Clear()
+        counter = 0
+        Dim oldControls(ControlPanel.Controls.Count - 1) As Control
+        ControlPanel.Controls.CopyTo(oldControls, 0)
         ControlPanel.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
         AddRow()
     End Sub
     ''' <summary>
