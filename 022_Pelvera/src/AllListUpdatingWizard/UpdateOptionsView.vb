@@ -19,8 +19,12 @@ Friend Class UpdateOptionsView
         m_UpdateActionTaskSettings = actionTaskSettings
         InitializeComponent()
         ' The icons are resized to 16x16 to match the PictureBox size set in the designer.
-        TimestampFolderBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap
-        UpdateWithoutVersionOptionBox.Image = New Icon(SystemIcons.Exclamation, 16, 16).ToBitmap
+        Using informationIcon As New Icon(SystemIcons.Information, 16, 16)
+            TimestampFolderBox.Image = informationIcon.ToBitmap()
+        End Using
+        Using exclamationIcon As New Icon(SystemIcons.Exclamation, 16, 16)
+            UpdateWithoutVersionOptionBox.Image = exclamationIcon.ToBitmap()
+        End Using
     End Sub
 
     Public Overrides Sub Load()
