@@ -30,7 +30,9 @@ Public Class MappingView
         Me.InitializeComponent()
         ' The information icon is scaled to 16x16 to match the picture box that carries the
         ' user-option tooltip.
-        Me.imgSelectedSite.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using informationIcon As New System.Drawing.Icon(SystemIcons.Information, 16, 16)
+            Me.imgSelectedSite.Image = informationIcon.ToBitmap()
+        End Using
     End Sub
 
 #Region "IWizardViewTransition"
