@@ -29,8 +29,10 @@ Friend Class SourceListColumnView
 
         InitializeComponent()
 
-        UserDefinedColumnsPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
-        SelectedColumnsPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using informationIcon As New System.Drawing.Icon(SystemIcons.Information, 16, 16)
+            UserDefinedColumnsPictureBox.Image = informationIcon.ToBitmap()
+            SelectedColumnsPictureBox.Image = informationIcon.ToBitmap()
+        End Using
     End Sub
 #End Region
 
