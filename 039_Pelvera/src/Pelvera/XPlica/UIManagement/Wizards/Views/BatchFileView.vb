@@ -237,9 +237,11 @@ Public Class BatchFileView
     'Loading all the componenets
     Public Overrides Sub Load()
 
-        CreatePictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
-        MergePictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
-        ReplacePictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using informationIcon As New Icon(SystemIcons.Information, 16, 16)
+            CreatePictureBox.Image = informationIcon.ToBitmap()
+            MergePictureBox.Image = informationIcon.ToBitmap()
+            ReplacePictureBox.Image = informationIcon.ToBitmap()
+        End Using
 
         ' File migration tasks hide the site, list and folder options.
         If _taskSettings.TaskType.Contains("FileMigration") Then
