@@ -185,6 +185,33 @@ Public Class ExportWizardTests
         Assert.Equal(5, settings.FileOptions.VersionNRange)
     End Sub
 
+    ' Job 5: the site filter dialog changes the task's site rules only when OK's check passes; an open row without an
+    ' operator is refused (its message is answered here) and the stored rules stay as they were.
+    <Fact>
+    Public Sub SiteFilterDialogKeepsTheSiteRulesWhenOkRefusesTheOpenRow()
+        Dim rules As New Pelvera.TorbeNo.Exporting.Model.RulePair()
+        rules.WebMetadataRules.Add(New MigrationRules("Title equals A", "Title|Eq|A"))
+        Dim messages As Integer = 0
+        Dim messageTimer As New Timer With {.Interval = 200}
+        AddHandler messageTimer.Tick, Sub()
+                                          Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                          If box Is Nothing Then Return
+                                          messages += 1
+                                          box.Controls.OfType(Of Button)().First().PerformClick()
+                                      End Sub
+        Using dialog As New Pelvera.XPlica.UIManagement.SiteFilterConditions(rules)
+            dialog.Show()
+            DirectCast(dialog.ControlPanel.Controls(dialog.ControlPanel.Controls.Count - 6), ComboBox).SelectedIndex = 0
+            messageTimer.Start()
+            dialog.OK_Button.PerformClick()
+            messageTimer.Stop()
+        End Using
+
+        Assert.Equal(1, messages)
+        Assert.Equal("Title equals A", Assert.Single(rules.WebMetadataRules).DisplayRule)
+        Assert.False(rules.WebRuleSettings.ApplyMigrationCondition)
+    End Sub
+
     ' Job 6: the publish wizard's source site page shows a task's stored sign-in: its authentication and the stored
     ' profile, with the password masked.
     <Fact>
