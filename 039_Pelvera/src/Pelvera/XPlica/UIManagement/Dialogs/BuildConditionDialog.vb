@@ -37,7 +37,7 @@ Public Class BuildConditionDialog
     ''' Starting operators for every new row. The handlers then prune or extend each row's own list
     ''' according to its field type.
     ''' </summary>
-    Private operatorList() As String = New String() {Operators.aeq, Operators.lt, Operators.eq, Operators.neq, Operators.alt, Operators.gt, Operators.DoesNotContain, Operators.Contains}
+    Private operatorList() As String = New String() {Operators.aeq, Operators.lt, Operators.eq, Operators.neq, Operators.alt, Operators.gt, Operators.DoesNotContain, Operators.Contains, Operators.ModifiedDate}
     ''' <summary>
     ''' The connector text is used directly as a CAML element name.
     ''' </summary>
@@ -58,6 +58,10 @@ Public Class BuildConditionDialog
     ''' Name of the property currently being typed in the live row; see OnPropertyChanged.
     ''' </summary>
     Private _lastProperty As String = String.Empty
+    ''' <summary>
+    ''' The task's field names as OnLoad found them; Cancel puts them back.
+    ''' </summary>
+    Private _savedFieldNames As List(Of FieldNameCollection)
 
     ''' <summary>
     ''' ConditionDialog Constructor Method
@@ -265,9 +269,13 @@ Public Class BuildConditionDialog
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
-        ' Cancel leaves the stored rules untouched. FieldNameCollection entries added or renamed
-        ' while typing a property stay in the task settings.
+        ' Cancel leaves the stored rules untouched, and drops the FieldNameCollection entries
+        ' added while typing a property.
         _fieldInfoList.Clear()
+        If _savedFieldNames IsNot Nothing Then
+            _taskSettings.FieldNameCollection.Clear()
+            _taskSettings.FieldNameCollection.AddRange(_savedFieldNames)
+        End If
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
@@ -279,6 +287,7 @@ Public Class BuildConditionDialog
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         Try
             'Adding User defined metadata list to the available metadata list
+            _savedFieldNames = New List(Of FieldNameCollection)(_taskSettings.FieldNameCollection)
             For Each item As FieldNameCollection In _taskSettings.FieldNameCollection
                 ' User-defined fields are appended after the system fields, so they appear after
                 ' them in each property list.
@@ -331,18 +340,19 @@ Public Class BuildConditionDialog
                     Dim ruleIndex As Integer = rules.First().Count
                     controlList.Remove(rules.First())
                     Dim index As Object = ControlPanel.Controls.IndexOf(CType(sender, Button))
-                    ' Removal runs from the button backwards, so each index stays valid: after
-                    ' RemoveAt(index) the control at index - 1 is still the one just before it.
+                    ' Removal runs from the button backwards, so each index stays valid: disposing
+                    ' the control at index also removes it from the panel, and the control at
+                    ' index - 1 is still the one just before it.
                     ' The nine calls drop the whole row, button first and property box last.
-                    ControlPanel.Controls.RemoveAt(index)
-                    ControlPanel.Controls.RemoveAt(index - 1)
-                    ControlPanel.Controls.RemoveAt(index - 2)
-                    ControlPanel.Controls.RemoveAt(index - 3)
-                    ControlPanel.Controls.RemoveAt(index - 4)
-                    ControlPanel.Controls.RemoveAt(index - 5)
-                    ControlPanel.Controls.RemoveAt(index - 6)
-                    ControlPanel.Controls.RemoveAt(index - 7)
-                    ControlPanel.Controls.RemoveAt(index - 8)
+                    ControlPanel.Controls.Item(index).Dispose()
+                    ControlPanel.Controls.Item(index - 1).Dispose()
+                    ControlPanel.Controls.Item(index - 2).Dispose()
+                    ControlPanel.Controls.Item(index - 3).Dispose()
+                    ControlPanel.Controls.Item(index - 4).Dispose()
+                    ControlPanel.Controls.Item(index - 5).Dispose()
+                    ControlPanel.Controls.Item(index - 6).Dispose()
+                    ControlPanel.Controls.Item(index - 7).Dispose()
+                    ControlPanel.Controls.Item(index - 8).Dispose()
                     For i As Integer = ruleIndex - 1 To controlList.Count - 1
                         ' Later rows shift down by one, and Count and the control names are
                         ' rewritten to i + 1 so they stay one-based and without gaps. Removing row
@@ -781,9 +791,21 @@ Public Class BuildConditionDialog
             ' property changes.
             LoadOperators(sender, True)
             Dim getFieldInfo = _fieldInfoList.Find(Function(c) c.FieldName.Equals(cboProperty.Text, StringComparison.InvariantCultureIgnoreCase))
-            ' A known name only copies its field type into the live row's type box.
+            ' A known name copies its field type into the live row's type box, and drops the
+            ' entry left behind while part of the name was being typed.
             If getFieldInfo IsNot Nothing Then
                 cbFieldType.Text = getFieldInfo.FieldType
+                If String.IsNullOrEmpty(_lastProperty) = False AndAlso String.Equals(_lastProperty, cboProperty.Text, StringComparison.InvariantCultureIgnoreCase) = False Then
+                    Dim partialField = _fieldInfoList.Find(Function(c) c.FieldName.Equals(_lastProperty, StringComparison.InvariantCultureIgnoreCase))
+                    Dim partialMetadata = _taskSettings.FieldNameCollection.Find(Function(z) z.DisplayName.Equals(_lastProperty, StringComparison.InvariantCultureIgnoreCase))
+                    If partialField IsNot Nothing Then
+                        _fieldInfoList.Remove(partialField)
+                    End If
+                    If partialMetadata IsNot Nothing Then
+                        _taskSettings.FieldNameCollection.Remove(partialMetadata)
+                    End If
+                    _lastProperty = String.Empty
+                End If
             Else
                 ' _lastProperty holds the name being typed into the live row. The first keystroke
                 ' adds a new field entry, and later keystrokes rename that entry instead of adding
@@ -885,6 +907,7 @@ Public Class BuildConditionDialog
             cbFieldType.Items.AddRange(fieldTypeList)
             cbBooleanValue.Items.Add(FieldValues.YesBoolean)
             cbBooleanValue.Items.Add(FieldValues.NoBoolean)
+            cboModifiedDateValue.Items.AddRange(New String() {DialogCaptions.IsToday, DialogCaptions.IsYesterday, DialogCaptions.IsTomorrow, DialogCaptions.LastWeek, DialogCaptions.ThisWeek, DialogCaptions.NextWeek, DialogCaptions.ThisMonth, DialogCaptions.NextMonth})
 
             ' Image 0 marks this as the row's add button.
             btnUpdater.ImageList = Me.ilButtonImages
@@ -1061,11 +1084,10 @@ Public Class BuildConditionDialog
             Dim fieldDetails As FieldInfo
             Dim ruleValue As RuleInfo = Nothing
             Dim subRule As SubRuleInfo = Nothing
-            ' A typed property has no SelectedItem, so it is looked up by name. This lookup is an
-            ' exact, case-sensitive match, unlike the case-insensitive lookups elsewhere in the
-            ' dialog.
+            ' A typed property has no SelectedItem, so it is looked up by name. This lookup ignores
+            ' case, like the other lookups in the dialog.
             If control.PropertyValue.SelectedItem Is Nothing Then
-                fieldDetails = _fieldInfoList.Find(Function(c) c.FieldName.Equals(control.PropertyValue.Text))
+                fieldDetails = _fieldInfoList.Find(Function(c) c.FieldName.Equals(control.PropertyValue.Text, StringComparison.InvariantCultureIgnoreCase))
             Else
                 fieldDetails = CType(control.PropertyValue.SelectedItem, FieldInfo)
             End If
@@ -1237,10 +1259,10 @@ Public Class BuildConditionDialog
                 ElseIf ruleList.Item(0).BooleanValue.Visible Then
                     valueRefElement.InnerText = ruleList.Item(0).BooleanValue.Text
                 End If
-                ' GetOperator is given the text box contents, and these decide between Eq and
-                ' IsNull, or Neq and IsNotNull.
-                Dim withQuotes As String = CType(GetOperator(ruleList.Item(0).OperatorValue.Text, ruleList.Item(0).ConstantValue.Text), String)
-                operatorElement = queryDocument.CreateElement(CType(GetOperator(ruleList.Item(0).OperatorValue.Text, ruleList.Item(0).ConstantValue.Text), String))
+                ' GetOperator is given the shown value, the text box contents when the text box is
+                ' visible, and this decides between Eq and IsNull, or Neq and IsNotNull.
+                Dim withQuotes As String = CType(GetOperator(ruleList.Item(0).OperatorValue.Text, If(ruleList.Item(0).ConstantValue.Visible, ruleList.Item(0).ConstantValue.Text, valueRefElement.InnerText)), String)
+                operatorElement = queryDocument.CreateElement(withQuotes)
                 operatorElement.AppendChild(fieldRefElement)
                 ' IsNull and IsNotNull carry only a FieldRef, with no Value.
                 If withQuotes.Equals(CamlCreationFields.IsNull) = False And withQuotes.Equals(CamlCreationFields.IsNotNull) = False Then
@@ -1276,7 +1298,7 @@ Public Class BuildConditionDialog
                         ElseIf ruleList.Item(count).BooleanValue.Visible Then
                             valueRefElement.InnerText = ruleList.Item(count).BooleanValue.Text
                         End If
-                        Dim withQuotes As String = CType(GetOperator(ruleList.Item(count).OperatorValue.Text, ruleList.Item(count).ConstantValue.Text), String)
+                        Dim withQuotes As String = CType(GetOperator(ruleList.Item(count).OperatorValue.Text, If(ruleList.Item(count).ConstantValue.Visible, ruleList.Item(count).ConstantValue.Text, valueRefElement.InnerText)), String)
                         operatorElement = queryDocument.CreateElement(withQuotes)
                         operatorElement.AppendChild(fieldRefElement)
                         If withQuotes.Equals(CamlCreationFields.IsNull) = False And withQuotes.Equals(CamlCreationFields.IsNotNull) = False Then
