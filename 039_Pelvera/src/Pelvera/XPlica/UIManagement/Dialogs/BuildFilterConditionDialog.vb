@@ -38,7 +38,7 @@ Public Class BuildFilterConditionDialog
     Dim controlList As New List(Of RuleInformation)
     Private cbFieldType As ComboBox
     Private cbBooleanValue As ComboBox
-    Dim operatorList() As String = {XPString.GreaterThan, XPString.LessThan, XPString.Equals, XPString.NotEqual, XPString.GreaterThanOrEqual, XPString.LessThanOrEqual, XPString.Contains, XPString.BeginsWith}
+    Dim operatorList() As String = {XPString.GreaterThan, XPString.LessThan, XPString.Equals, XPString.NotEqual, XPString.GreaterThanOrEqual, XPString.LessThanOrEqual, XPString.Contains, XPString.BeginsWith, XPString.BetweenDate}
     Dim connectorList() As String = {XPString.And, XPString.Or}
     Dim fieldTypeList() As String = {XPString.Text, XPString.Choice, XPString.Boolean, XPString.Note, XPString.Currency, XPString.Person, XPString.DateTime, XPString.Lookup, XPString.Number, XPString.YesNo, XPString.MultipleLookup}
     Dim _fieldInfoList As New List(Of FieldInfo)
@@ -142,7 +142,7 @@ Public Class BuildFilterConditionDialog
                                     newRule.ModifiedDateValue = Me.ControlPanel.Controls(index + 6)
                                 End If
                             ElseIf TypeOf (Me.ControlPanel.Controls(index + 4)) Is ComboBox Then
-                                If Me.ControlPanel.Controls(index + 5).Name.Contains(XPString.BooleanValue) Then
+                                If Me.ControlPanel.Controls(index + 4).Name.Contains(XPString.BooleanValue) Then
                                     newRule.BooleanValue = Me.ControlPanel.Controls(index + 4)
                                     newRule.DatePicker = Me.ControlPanel.Controls(index + 5)
                                     newRule.ModifiedDateValue = Me.ControlPanel.Controls(index + 6)
@@ -177,7 +177,7 @@ Public Class BuildFilterConditionDialog
                                     newRule.ModifiedDateValue = Me.ControlPanel.Controls(6)
                                 End If
                             ElseIf TypeOf (Me.ControlPanel.Controls(4)) Is ComboBox Then
-                                If Me.ControlPanel.Controls(5).Name.Contains(XPString.BooleanValue) Then
+                                If Me.ControlPanel.Controls(4).Name.Contains(XPString.BooleanValue) Then
                                     newRule.BooleanValue = Me.ControlPanel.Controls(4)
                                     newRule.DatePicker = Me.ControlPanel.Controls(5)
                                     newRule.ModifiedDateValue = Me.ControlPanel.Controls(6)
@@ -829,6 +829,7 @@ Public Class BuildFilterConditionDialog
             Me.cbFieldType.Items.AddRange(Me.fieldTypeList)
             Me.cbBooleanValue.Items.Add(XPString.Yes)
             Me.cbBooleanValue.Items.Add(XPString.No)
+            Me.cboModifiedDateValue.Items.AddRange(New String() {XPString.Today, XPString.Yesterday, XPString.Tomorrow, XPString.ThisWeek, XPString.LastWeek, XPString.NextWeek, XPString.ThisMonth, XPString.LastMonth})
             Me.btnUpdater.ImageList = Me.ilButtonImages
             Me.btnUpdater.ImageIndex = 0
             Me.btnUpdater.UseVisualStyleBackColor = True
@@ -979,10 +980,10 @@ Public Class BuildFilterConditionDialog
         Try
             Dim displayRule, internalruleName As String
             Dim field As FieldInfo
-            ' A typed name has no selected item and is matched case-sensitively here, unlike the
-            ' case-insensitive lookups elsewhere.
+            ' A typed name has no selected item and is matched ignoring case, like the lookups
+            ' elsewhere.
             If rowRule.PropertyValue.SelectedItem Is Nothing Then
-                field = Me._fieldInfoList.Find(Function(c) c.FieldName.Equals(rowRule.PropertyValue.Text))
+                field = Me._fieldInfoList.Find(Function(c) c.FieldName.Equals(rowRule.PropertyValue.Text, StringComparison.InvariantCultureIgnoreCase))
             Else
                 field = CType(rowRule.PropertyValue.SelectedItem, FieldInfo)
             End If
