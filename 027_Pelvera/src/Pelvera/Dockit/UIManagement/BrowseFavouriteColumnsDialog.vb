@@ -141,14 +141,14 @@ Public Class BrowseFavouriteColumnsDialog
         GridView.LockWindowUpdate(Handle)
 
         ' View is enabled only after a successful check, while Clear is always enabled. On failure
-        ' the previous column list is kept.
+        ' the column list stays empty.
         cmdViewExtractedMetadata.Enabled = extractionCompleted
         cmdClear.Enabled = True
+        ' The items are cleared before the box is unchecked, so the resulting SetAllSelected call
+        ' loops over an empty list. New items start unchecked.
+        lbcolumns.Items.Clear()
+        chkSelectAll.Checked = False
         If extractionCompleted Then
-            ' The items are cleared before the box is unchecked, so the resulting SetAllSelected
-            ' call loops over an empty list. New items start unchecked.
-            lbcolumns.Items.Clear()
-            chkSelectAll.Checked = False
             For Each __column As DataColumn In FileInfoFetcher.ExtractedMetadataTable().Columns
                 lbcolumns.Items.Add(__column.ColumnName)
             Next
