@@ -62,6 +62,7 @@ Public Class ActivityLogDialog
             ' If the viewer is replaced after the first activation, tabs are rebuilt here; before
             ' that, OnActivated builds them.
             If Me.headerProcessed = True Then
+                Me.ProcessHeader()
                 ' Now we can fill the activities..
                 Me.ProcessTabs()
                 Me.Refresh()
