@@ -123,6 +123,40 @@ Public Class TaskWizardTests
         Assert.Equal("changed-pw", CType(Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(saved.DestinationSite.UserContextName), Net.NetworkCredential).Password)
     End Sub
 
+    ' Job 2 (conditions page): the item condition dialog the page opens stores a Created rule on a relative date, chosen
+    ' from the row's operators and the date box's captions.
+    <Fact>
+    Public Sub ConditionDialogStoresARelativeDateRuleOnCreated()
+        Dim settings As New TaskSettings()
+        Using dialog As New Pelvera.XPlica.UIManagement.Dialogs.BuildConditionDialog(False, settings)
+            dialog.Show()
+            DirectCast(dialog.Controls.Find("Property0", True)(0), ComboBox).SelectedIndex = 0
+            Dim operatorBox As ComboBox = DirectCast(dialog.Controls.Find("Operator0", True)(0), ComboBox)
+            Assert.Contains(Pelvera.XPlica.UIManagement.Dialogs.Operators.ModifiedDate, operatorBox.Items.Cast(Of String)())
+            operatorBox.SelectedItem = Pelvera.XPlica.UIManagement.Dialogs.Operators.ModifiedDate
+            Dim dateBox As ComboBox = DirectCast(dialog.Controls.Find("cboModifiedDateValue0", True)(0), ComboBox)
+            Assert.Contains(Pelvera.XPlica.UIManagement.Dialogs.DialogCaptions.IsToday, dateBox.Items.Cast(Of String)())
+            dateBox.SelectedItem = Pelvera.XPlica.UIManagement.Dialogs.DialogCaptions.IsToday
+            DirectCast(dialog.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+        End Using
+
+        Assert.Contains(Pelvera.XPlica.UIManagement.Dialogs.DialogCaptions.IsToday, Assert.Single(settings.ItemMetadataRules).InternalRule)
+    End Sub
+
+    ' Job 2 (conditions page): a date rule with the equal operator is queried for the picked date, not for an empty field.
+    <Fact>
+    Public Sub ConditionDialogQueriesAnEqualDateRuleForThePickedDate()
+        Using dialog As New Pelvera.XPlica.UIManagement.Dialogs.BuildConditionDialog(False, New TaskSettings())
+            dialog.Show()
+            DirectCast(dialog.Controls.Find("Property0", True)(0), ComboBox).SelectedIndex = 0
+            DirectCast(dialog.Controls.Find("Operator0", True)(0), ComboBox).SelectedItem = Pelvera.XPlica.UIManagement.Dialogs.Operators.eq
+            DirectCast(dialog.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+
+            Assert.Contains("<" & Pelvera.XPlica.UIManagement.Dialogs.CamlCreationFields.Eq, dialog.Query)
+            Assert.DoesNotContain(Pelvera.XPlica.UIManagement.Dialogs.CamlCreationFields.IsNull, dialog.Query)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
         Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)
