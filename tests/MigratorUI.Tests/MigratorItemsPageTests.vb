@@ -95,6 +95,40 @@ Public Class MigratorItemsPageTests
         End Using
     End Sub
 
+    ' A row's Filter (FilterDialog, basic filters) opens the item condition dialog on the row's rules: a rule stored by
+    ' its OK is still stored when a later OK is refused for an unfinished row and the dialog is then cancelled.
+    <Fact>
+    Public Sub FilterConditionDialogKeepsTheStoredRuleWhenARefusedOkIsCancelled()
+        Dim rules As New Pelvera.TorbeNo.Exporting.Model.RulePair()
+        Using first As New Pelvera.XPlica.UIManagement.Dialogs.BuildFilterConditionDialog(False, rules)
+            first.Show()
+            DirectCast(first.Controls.Find(XPString.PropertyValue & "0", True)(0), ComboBox).SelectedIndex = 6
+            DirectCast(first.Controls.Find(XPString.OperatorValue & "0", True)(0), ComboBox).SelectedItem = XPString.Equals
+            first.Controls.Find(XPString.ValueElement & "0", True)(0).Text = "2"
+            DirectCast(first.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+        End Using
+        Assert.Single(rules.ItemMetadataRules)
+
+        Dim messageTimer As New Timer With {.Interval = 200}
+        AddHandler messageTimer.Tick, Sub()
+                                          Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                          If box IsNot Nothing Then box.Controls.OfType(Of Button)().First().PerformClick()
+                                      End Sub
+        Using second As New Pelvera.XPlica.UIManagement.Dialogs.BuildFilterConditionDialog(False, rules)
+            second.Show()
+            ' The unfinished row: a property and no operator.
+            Dim panel As Control = second.Controls.Find("ControlPanel", True)(0)
+            DirectCast(panel.Controls(panel.Controls.Count - 9), ComboBox).SelectedIndex = 6
+            messageTimer.Start()
+            DirectCast(second.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+            messageTimer.Stop()
+            DirectCast(second.Controls.Find("Cancel_Button", True)(0), Button).PerformClick()
+        End Using
+        messageTimer.Dispose()
+
+        Assert.Single(rules.ItemMetadataRules)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Pelvera.Windows.Application.Logging.ErrorLog.CloseErrorLogWriter(Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter)
         For Each variable As String In New String() {"PELVERA_DATA_ROOT", "PELVERA_SCHEDULER_STORE"}
