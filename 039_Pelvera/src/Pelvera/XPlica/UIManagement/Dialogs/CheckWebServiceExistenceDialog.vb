@@ -330,6 +330,7 @@ Public Class CheckWebServiceExistenceDialog
     Private Sub ProfileManagerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
         Dim newProfileDialog As MetadataViewer.ProfileManagerForm = New MetadataViewer.ProfileManagerForm()
         newProfileDialog.ShowDialog(Me)
+        newProfileDialog.Dispose()
         Me.GetPorts()
     End Sub
     Private Sub ProfileList_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ProfileList.KeyPress
