@@ -474,11 +474,11 @@ Namespace Pelvera.XPlica.UIManagement
                                 End If
                             Next
                             ' Drops the first two characters of the joined names. With no
-                            ' non-blank names the builder is empty and Remove throws. The Catch
-                            ' logs it, the override row is not written, and Finally still closes
-                            ' the table.
-                            strColumnString.Remove(0, 2)
-                            AddTableRow(My.Resources.ColumnWindowTitle, strColumnString.ToString, False, False)
+                            ' non-blank names the builder is empty and the column row is left out.
+                            If strColumnString.Length > 0 Then
+                                strColumnString.Remove(0, 2)
+                                AddTableRow(My.Resources.ColumnWindowTitle, strColumnString.ToString, False, False)
+                            End If
                         Case ExportSharePointColumnsOptions.None
                             AddTableRow(My.Resources.Columns, My.Resources.NoneColumn, False, False)
                     End Select
