@@ -354,10 +354,11 @@ Namespace Pelvera.Dockit.AllList.UIManagement
                     Next
                     ' Drops the leading separator added before the first column, which assumes the
                     ' text from SeparatorFormat starts with a two-character separator. With no
-                    ' columns the builder is empty and Remove throws. The catch logs it and the
-                    ' table is still closed.
-                    builder.Remove(0, 2)
-                    AddTableRow(Constants.Columns, builder.ToString())
+                    ' columns the builder is empty and the column row is left out.
+                    If builder.Length > 0 Then
+                        builder.Remove(0, 2)
+                        AddTableRow(Constants.Columns, builder.ToString())
+                    End If
                 End If
                 If settings.Metadata.AttachmentOption Then
                     AddTableRow(Constants.AttachmentColumn, settings.Metadata.AttachmentColumn)
