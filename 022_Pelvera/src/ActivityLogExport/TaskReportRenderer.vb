@@ -351,10 +351,11 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                     ColumnBuilder.AppendFormat(FormulaStrings.cln(), sColumnName)
                 Next
                 ' Drops the first two characters of the joined text. With an empty column list the
-                ' builder is empty, so Remove throws ArgumentOutOfRangeException. That is caught
-                ' below, and the column and attachment rows are then omitted.
-                ColumnBuilder.Remove(0, 2)
-                WriteProperty(FormulaStrings.clo(), ColumnBuilder.ToString)
+                ' builder is empty and the column row is left out.
+                If ColumnBuilder.Length > 0 Then
+                    ColumnBuilder.Remove(0, 2)
+                    WriteProperty(FormulaStrings.clo(), ColumnBuilder.ToString)
+                End If
             End If
 
             If objTasksettings.Metadata.AttachmentOption Then
