@@ -2005,7 +2005,7 @@ Namespace Pelvera.XPlica.UIManagement
         Private Sub WriteFolderMigrationConditions(ByVal settings As TaskSettings)
             Try
                 If settings.TaskType <> My.Resources.MigrationTaskTypeName Then
-                    If Not settings.FolderMetadataRules Is Nothing Then
+                    If Not settings.FolderRuleSettings Is Nothing Then
                         Dim folderRuleSetting As FolderRuleSettings = settings.FolderRuleSettings
                         StartParagraph()
                         WriteTableTitle(My.Resources.FolderMigrationLabelText)
