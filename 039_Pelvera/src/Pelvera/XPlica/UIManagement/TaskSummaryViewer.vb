@@ -1324,7 +1324,7 @@ Namespace Pelvera.XPlica.UIManagement
 
 
             Catch ex As Exception
-
+                ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.UIMappingOptionsDetails, ex.Message)
             Finally
                 If TableCreated = True Then
                     EndTable()
@@ -1351,7 +1351,7 @@ Namespace Pelvera.XPlica.UIManagement
                     _documentTextBuilder.AppendLine("<th class=""templateTable"">" & My.Resources.UIValue & "</th>")
                     _documentTextBuilder.AppendLine()
                     ' The manager is loaded after the header row has been written. If loading
-                    ' fails, the exception is dropped by the Catch and Finally closes a table that
+                    ' fails, the Catch logs the exception and Finally closes a table that
                     ' has headers only.
                     Dim columnCreationManager As ColumnCreationOptionsmanager = ColumnCreationOptionsmanager.CreateInstance(settings.Lookup.ColumnCreationOptionTemplateName, False)
                     For Each mappedRefColumn As ColumnOptions In columnCreationManager.columnOption.columns
@@ -1370,7 +1370,7 @@ Namespace Pelvera.XPlica.UIManagement
                 End If
 
             Catch ex As System.Exception
-
+                ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.UIMappingOptionsDetails, ex.Message)
             Finally
                 If tableCreated = True Then
                     EndTable()
@@ -1404,7 +1404,7 @@ Namespace Pelvera.XPlica.UIManagement
                 End If
 
             Catch ex As System.Exception
-
+                ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.UIMappingOptionsDetails, ex.Message)
             Finally
                 If tableCreated = True Then
                     EndTable()
