@@ -1168,6 +1168,8 @@ Namespace Pelvera.XPlica.UIManagement
                             AddMappingTableRow(My.Resources.ContentTypeLabel, My.Resources.StaticValueopt, My.Resources.OptionName + " " + My.Resources.ApplyNoneContentType, mapping.MetadataSettings.AlternateFolderContentType)
                     End Select
 
+                    EndTable()
+                    EndParagraph()
                     StartParagraph()
                     WriteTableTitle(My.Resources.FileDetails)
                     StartTemplateTable()
@@ -1265,6 +1267,8 @@ Namespace Pelvera.XPlica.UIManagement
 
                     ' The column table appears only when the template maps at least one column.
                     If mapping.ColumnMapping.columns.Count > 0 Then
+                        EndTable()
+                        EndParagraph()
                         StartParagraph()
                         WriteTableTitle(My.Resources.UiColumnMappingDetails)
                         StartTemplateTable()
