@@ -191,9 +191,8 @@ Public Class MigrationConditionsDialog
         Try
 
             If _isWebCondition = True Then
-                ' Clear comes before the rows are appended to _metadataRules, which LoadRules took
-                ' from this settings property. The rule list is rebuilt from RulesList rather than
-                ' extended.
+                ' Clear comes before the rows are appended to this settings property, so the rule
+                ' list is rebuilt from RulesList rather than extended.
                 _taskSettings.WebMetadataRules.Clear()
                 ' An empty list switches the condition off.
                 _webRuleSettings.ApplyMigrationCondition = RulesList.Items.Count > 0
@@ -201,7 +200,7 @@ Public Class MigrationConditionsDialog
                 For Each Rule As RuleInfo In RulesList.Items
                     ' Web and list rows keep only the display and internal text. Sub rules are
                     ' carried over only for folder and item conditions.
-                    _metadataRules.Add(New MigrationRules(Rule.DisplayRule, Rule.InternalRule))
+                    _taskSettings.WebMetadataRules.Add(New MigrationRules(Rule.DisplayRule, Rule.InternalRule))
                 Next
             End If
 
@@ -210,7 +209,7 @@ Public Class MigrationConditionsDialog
                 _listRuleSettings.ApplyMigrationCondition = RulesList.Items.Count > 0
                 _listRuleSettings.MigrateIfRuleSatisfied = ImportRadioButton.Checked
                 For Each Rule As RuleInfo In RulesList.Items
-                    _metadataRules.Add(New MigrationRules(Rule.DisplayRule, Rule.InternalRule))
+                    _taskSettings.ListMetadataRules.Add(New MigrationRules(Rule.DisplayRule, Rule.InternalRule))
                 Next
             End If
 
@@ -228,7 +227,7 @@ Public Class MigrationConditionsDialog
                         itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(Rule.subRuleInfo.DisplayName, Rule.subRuleInfo.InternalName, Rule.subRuleInfo.RuleOperator, Rule.subRuleInfo.Value, Rule.subRuleInfo.Type, Rule.subRuleInfo.Relation)
                     End If
 
-                    _metadataRules.Add(itemRule)
+                    _taskSettings.FolderMetadataRules.Add(itemRule)
                 Next
             End If
 
@@ -241,7 +240,7 @@ Public Class MigrationConditionsDialog
                     If Rule.subRuleInfo IsNot Nothing Then
                         itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(Rule.subRuleInfo.DisplayName, Rule.subRuleInfo.InternalName, Rule.subRuleInfo.RuleOperator, Rule.subRuleInfo.Value, Rule.subRuleInfo.Type, Rule.subRuleInfo.Relation)
                     End If
-                    _metadataRules.Add(itemRule)
+                    _taskSettings.ItemMetadataRules.Add(itemRule)
                 Next
             End If
 
