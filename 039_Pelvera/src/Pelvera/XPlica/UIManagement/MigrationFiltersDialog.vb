@@ -167,8 +167,7 @@ Public Class MigrationFiltersDialog
     ''' <summary>
     ''' Writes the list back into the rule set chosen by the condition flags. Each flagged block is
     ''' independent, so every flag that is True has its own collection rewritten. New rules are
-    ''' added to _metadataRules, which LoadRules took from the same RulePair collection that is
-    ''' cleared here, so Load must have run before Save. ApplyMigrationCondition is on only when at
+    ''' added to the RulePair collection that is cleared here, and Load must have run before Save. ApplyMigrationCondition is on only when at
     ''' least one row exists, and MigrateIfRuleSatisfied follows the Import radio button. Exceptions
     ''' are only logged, and the caller still sets DialogResult.OK afterwards.
     ''' </summary>
@@ -182,7 +181,7 @@ Public Class MigrationFiltersDialog
                 Me._webRuleSettings.ApplyMigrationCondition = (Me.RulesList.Items.Count > 0)
                 Me._webRuleSettings.MigrateIfRuleSatisfied = Me.ImportRadioButton.Checked
                 For Each item As RuleInfo In Me.RulesList.Items
-                    Me._metadataRules.Add(New MigrationRules(item.DisplayRule, item.InternalRule))
+                    Me._taskSettings.WebMetadataRules.Add(New MigrationRules(item.DisplayRule, item.InternalRule))
                 Next
             End If
 
@@ -191,7 +190,7 @@ Public Class MigrationFiltersDialog
                 Me._listRuleSettings.ApplyMigrationCondition = (Me.RulesList.Items.Count > 0)
                 Me._listRuleSettings.MigrateIfRuleSatisfied = Me.ImportRadioButton.Checked
                 For Each item As RuleInfo In Me.RulesList.Items
-                    Me._metadataRules.Add(New MigrationRules(item.DisplayRule, item.InternalRule))
+                    Me._taskSettings.ListMetadataRules.Add(New MigrationRules(item.DisplayRule, item.InternalRule))
                 Next
             End If
             ' Folder and item rules keep the structured sub-rule when a row has one. Rows built
@@ -206,7 +205,7 @@ Public Class MigrationFiltersDialog
                     If item.subRuleInfo IsNot Nothing Then
                         rule.SubRules = New MetadataSubRules(item.subRuleInfo.DisplayName, item.subRuleInfo.InternalName, item.subRuleInfo.RuleOperator, item.subRuleInfo.Value, item.subRuleInfo.Type, item.subRuleInfo.Relation)
                     End If
-                    Me._metadataRules.Add(rule)
+                    Me._taskSettings.FolderMetadataRules.Add(rule)
                 Next
             End If
             If Me._isItemCondition Then
@@ -218,7 +217,7 @@ Public Class MigrationFiltersDialog
                     If item.subRuleInfo IsNot Nothing Then
                         rule.SubRules = New MetadataSubRules(item.subRuleInfo.DisplayName, item.subRuleInfo.InternalName, item.subRuleInfo.RuleOperator, item.subRuleInfo.Value, item.subRuleInfo.Type, item.subRuleInfo.Relation)
                     End If
-                    Me._metadataRules.Add(rule)
+                    Me._taskSettings.ItemMetadataRules.Add(rule)
                 Next
             End If
         Catch ex As Exception
