@@ -430,9 +430,7 @@ Friend Class TemplateSettingsPage
                             For Each fileName In FileEntries
                                 fileInfor = New System.IO.FileInfo(fileName)
 
-                                ' Removes every occurrence of the extension text in the name. For
-                                ' "a.x.x", Extension is ".x" and the result is "a".
-                                temp_fileName = fileInfor.Name.Replace(fileInfor.Extension, "")
+                                temp_fileName = System.IO.Path.GetFileNameWithoutExtension(fileInfor.Name)
 
                                 Me.PermissionMappingComboBox.Items.Add(temp_fileName)
                             Next
@@ -447,7 +445,7 @@ Friend Class TemplateSettingsPage
                             For Each fileName In FileEntries
                                 fileInfor = New System.IO.FileInfo(fileName)
 
-                                temp_fileName = fileInfor.Name.Replace(fileInfor.Extension, "")
+                                temp_fileName = System.IO.Path.GetFileNameWithoutExtension(fileInfor.Name)
 
                                 Me.ListCreationOptionComboBox.Items.Add(temp_fileName)
                             Next
@@ -494,9 +492,10 @@ Friend Class TemplateSettingsPage
 
 
     Private Sub CheckServiceButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckServiceButton.Click
-        Dim fm As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
+        Using fm As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
 
-        fm.ShowDialog(Me)
+            fm.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub ManageTemplatesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageTemplatesButton.Click
@@ -516,6 +515,7 @@ Friend Class TemplateSettingsPage
 
         templatesForm = New ActivityLogReports.PermissionsForm(True)
         templatesForm.ShowDialog(Me)
+        templatesForm.Dispose()
 
         ' Reloads after the dialog because templates may have been added, renamed or deleted
         ' there. The order matters for the same reason as in Load.

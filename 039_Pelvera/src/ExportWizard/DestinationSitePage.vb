@@ -241,7 +241,7 @@ Partial Public Class DestinationSitePage
                         If _sitesError = String.Empty Then
                             ' A saved destination that was not rechecked has no open connection,
                             ' so the stored URL is accepted as it is.
-                            If isDestinationExists AndAlso dest Is Nothing Then
+                            If isDestinationExists AndAlso Not IsDirty AndAlso dest Is Nothing Then
                                 SiteUrlTextBox.Tag = Me.m_taskSettings.DestinationSite.URL
                             Else
                                 If Not dest Is Nothing Then
@@ -471,7 +471,7 @@ Partial Public Class DestinationSitePage
         Catch ex As __n9571a7e38acef1757c493517.ProcessException
             If ex.InnerException IsNot Nothing Then
                 If TypeOf ex.InnerException Is System.Web.Services.Protocols.SoapException Then
-                    _sitesError = CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
+                    _sitesError = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
                     If String.IsNullOrEmpty(_sitesError) Then
                         _sitesError = ex.InnerException.Message
                     End If
@@ -499,6 +499,7 @@ Partial Public Class DestinationSitePage
     Private Sub CredentialsDialogButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CredentialsDialogButton.Click
         Dim profileManager As New MetadataViewer.ProfileManagerForm
         profileManager.ShowDialog(Me)
+        profileManager.Dispose()
         PopulateSiteCredential()
     End Sub
 

@@ -507,10 +507,7 @@ Public Class MappingTemplatesPage
                             For Each fileName As String In files
                                 Dim oFileInfo As New System.IO.FileInfo(fileName)
                                 Dim sFileName As String
-                                ' Replace removes every occurrence of the extension text, not just
-                                ' the suffix. For example, "a.xml.b.xml" with Extension ".xml"
-                                ' becomes "a.b".
-                                sFileName = oFileInfo.Name.Replace(oFileInfo.Extension, "")
+                                sFileName = System.IO.Path.GetFileNameWithoutExtension(oFileInfo.Name)
                                 PermissionMappingCombo.Items.Add(sFileName)
                             Next
                         End If
@@ -524,7 +521,7 @@ Public Class MappingTemplatesPage
                             For Each fileName As String In files
                                 Dim oFileInfo As New System.IO.FileInfo(fileName)
                                 Dim sFileName As String
-                                sFileName = oFileInfo.Name.Replace(oFileInfo.Extension, "")
+                                sFileName = System.IO.Path.GetFileNameWithoutExtension(oFileInfo.Name)
                                 ListCreationOptionCombo.Items.Add(sFileName)
                             Next
 
@@ -574,8 +571,9 @@ Public Class MappingTemplatesPage
     Private permissionMappingSettings As Pelvera.XPlica.UserMappingSettings
     Private Sub CheckServiceButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckServiceButton.Click
 
-        Dim frmCheckWSAvbty As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
-        frmCheckWSAvbty.ShowDialog(Me)
+        Using frmCheckWSAvbty As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
+            frmCheckWSAvbty.ShowDialog(Me)
+        End Using
     End Sub
 
 
@@ -590,8 +588,9 @@ Public Class MappingTemplatesPage
         Dim selectedPermissionTemplate As String = PermissionMappingCombo.Text
 
 
-        Dim templateForm As New ActivityLogExport.MappingSettingsForm(True)
-        templateForm.ShowDialog(Me)
+        Using templateForm As New ActivityLogExport.MappingSettingsForm(True)
+            templateForm.ShowDialog(Me)
+        End Using
 
         ' The same dtf-then-fyd order as in Load. The editor may have added, renamed or deleted
         ' template files.

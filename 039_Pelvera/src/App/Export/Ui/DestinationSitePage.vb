@@ -416,7 +416,7 @@ Public Class DestinationSitePage
                 ' message is used instead.
                 If TypeOf ex.InnerException Is System.Web.Services.Protocols.SoapException Then
 
-                    errorMessage = CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText
+                    errorMessage = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)
 
                     If String.IsNullOrEmpty(errorMessage) Then
                         errorMessage = ex.InnerException.Message
@@ -472,6 +472,7 @@ Public Class DestinationSitePage
         Dim ModifyCredentials As New App.Levels.HelpDialog
 
         ModifyCredentials.ShowDialog(Me)
+        ModifyCredentials.Dispose()
 
         ' The list is reloaded after the dialog closes so it matches the credential store.
         LoadUserNames()

@@ -474,11 +474,11 @@ Namespace Pelvera.XPlica.UIManagement
                                 End If
                             Next
                             ' Drops the first two characters of the joined names. With no
-                            ' non-blank names the builder is empty and Remove throws. The Catch
-                            ' logs it, the override row is not written, and Finally still closes
-                            ' the table.
-                            strColumnString.Remove(0, 2)
-                            AddTableRow(My.Resources.ColumnWindowTitle, strColumnString.ToString, False, False)
+                            ' non-blank names the builder is empty and the column row is left out.
+                            If strColumnString.Length > 0 Then
+                                strColumnString.Remove(0, 2)
+                                AddTableRow(My.Resources.ColumnWindowTitle, strColumnString.ToString, False, False)
+                            End If
                         Case ExportSharePointColumnsOptions.None
                             AddTableRow(My.Resources.Columns, My.Resources.NoneColumn, False, False)
                     End Select
@@ -1168,6 +1168,8 @@ Namespace Pelvera.XPlica.UIManagement
                             AddMappingTableRow(My.Resources.ContentTypeLabel, My.Resources.StaticValueopt, My.Resources.OptionName + " " + My.Resources.ApplyNoneContentType, mapping.MetadataSettings.AlternateFolderContentType)
                     End Select
 
+                    EndTable()
+                    EndParagraph()
                     StartParagraph()
                     WriteTableTitle(My.Resources.FileDetails)
                     StartTemplateTable()
@@ -1265,6 +1267,8 @@ Namespace Pelvera.XPlica.UIManagement
 
                     ' The column table appears only when the template maps at least one column.
                     If mapping.ColumnMapping.columns.Count > 0 Then
+                        EndTable()
+                        EndParagraph()
                         StartParagraph()
                         WriteTableTitle(My.Resources.UiColumnMappingDetails)
                         StartTemplateTable()
@@ -1324,7 +1328,7 @@ Namespace Pelvera.XPlica.UIManagement
 
 
             Catch ex As Exception
-
+                ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.UIMappingOptionsDetails, ex.Message)
             Finally
                 If TableCreated = True Then
                     EndTable()
@@ -1351,7 +1355,7 @@ Namespace Pelvera.XPlica.UIManagement
                     _documentTextBuilder.AppendLine("<th class=""templateTable"">" & My.Resources.UIValue & "</th>")
                     _documentTextBuilder.AppendLine()
                     ' The manager is loaded after the header row has been written. If loading
-                    ' fails, the exception is dropped by the Catch and Finally closes a table that
+                    ' fails, the Catch logs the exception and Finally closes a table that
                     ' has headers only.
                     Dim columnCreationManager As ColumnCreationOptionsmanager = ColumnCreationOptionsmanager.CreateInstance(settings.Lookup.ColumnCreationOptionTemplateName, False)
                     For Each mappedRefColumn As ColumnOptions In columnCreationManager.columnOption.columns
@@ -1370,7 +1374,7 @@ Namespace Pelvera.XPlica.UIManagement
                 End If
 
             Catch ex As System.Exception
-
+                ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.UIMappingOptionsDetails, ex.Message)
             Finally
                 If tableCreated = True Then
                     EndTable()
@@ -1404,7 +1408,7 @@ Namespace Pelvera.XPlica.UIManagement
                 End If
 
             Catch ex As System.Exception
-
+                ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.UIMappingOptionsDetails, ex.Message)
             Finally
                 If tableCreated = True Then
                     EndTable()
@@ -2005,7 +2009,7 @@ Namespace Pelvera.XPlica.UIManagement
         Private Sub WriteFolderMigrationConditions(ByVal settings As TaskSettings)
             Try
                 If settings.TaskType <> My.Resources.MigrationTaskTypeName Then
-                    If Not settings.FolderMetadataRules Is Nothing Then
+                    If Not settings.FolderRuleSettings Is Nothing Then
                         Dim folderRuleSetting As FolderRuleSettings = settings.FolderRuleSettings
                         StartParagraph()
                         WriteTableTitle(My.Resources.FolderMigrationLabelText)

@@ -447,6 +447,7 @@ Namespace Pelvera.XPlica.UIManagement
                 ' ResolutionTipsNotFoundMessage.
                 If Not strmResolutionTipFile Is Nothing Then
                     browser.DocumentStream = strmResolutionTipFile
+                    strmResolutionTipFile = Nothing
                     browser.Refresh()
                 Else
                     browser.DocumentText = ComponentBaseName.ResolutionTipsNotFoundMessage
@@ -455,7 +456,7 @@ Namespace Pelvera.XPlica.UIManagement
                 browser.DocumentText = ComponentBaseName.ResolutionTipsNotFoundMessagePrefix & ex.Message & ComponentBaseName.ResolutionTipsNotFoundMessageSuffix
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ComponentBaseName.Error, ComponentBaseName.PopulateHTMLBrowserException, ex)
             Finally
-                ' The resource stream is closed here whether the load succeeded or not.
+                ' The resource stream is closed here unless it was handed to the browser.
                 If Not strmResolutionTipFile Is Nothing Then
                     strmResolutionTipFile.Close()
                     strmResolutionTipFile.Dispose()
@@ -1549,7 +1550,7 @@ Namespace Pelvera.XPlica.UIManagement
 
                     ' Only TaskErrorSaveHandler takes this branch. Its OnBeginPage creates a sheet
                     ' and takes up to 65535 rows off TotalRowCount, so the outer loop below runs
-                    ' once per sheet. It stops when the count is used up or a read fails.
+                    ' once per sheet. It stops when the count is used up, a read fails or the user cancels.
                     If TypeOf (loader) Is TaskErrorSaveHandler Then
                         'List Log
                         While (loader.TotalRowCount > 0 And bFilteredResultsBeingRead)
@@ -1576,6 +1577,7 @@ Namespace Pelvera.XPlica.UIManagement
                                     pagedLogReaderRows += 1
                                     Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt((pagedLogReaderRows / filteredRowCount) * 100))
                                     If Me.processStatusUpdater.IsCancelRequested Then
+                                        bFilteredResultsBeingRead = False
                                         Exit While
                                     End If
                                 End While 'pagedLogReaderRows < filterRowCount
@@ -1734,6 +1736,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 pagedLogReaderRows += 1
                                 Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt((pagedLogReaderRows / filteredRowCount) * 100))
                                 If Me.processStatusUpdater.IsCancelRequested Then
+                                    bFilteredResultsBeingRead = False
                                     Exit While
                                 End If
                             End While 'pagedLogReaderRows < filterRowCount
@@ -1833,7 +1836,7 @@ Namespace Pelvera.XPlica.UIManagement
                 Me.processStatusUpdater.CanCancel = True
 
                 ' Paged exactly like the ignored-files loop: one sheet per pass until
-                ' TotalRowCount is used up or a read fails.
+                ' TotalRowCount is used up, a read fails or the user cancels.
                 If bFilteredResultsBeingRead And filteredRowCount > 0 And Not drFilteredResult Is Nothing Then
 
                     'List Log
@@ -1859,6 +1862,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 pagedLogReaderRows += 1
                                 Me.processStatusUpdater.OnProcessStatusUpdate(loader.ProcessText, CInt((pagedLogReaderRows / filteredRowCount) * 100))
                                 If Me.processStatusUpdater.IsCancelRequested Then
+                                    bFilteredResultsBeingRead = False
                                     Exit While
                                 End If
                             End While 'pagedLogReaderRows < filterRowCount
@@ -2995,13 +2999,13 @@ Namespace Pelvera.XPlica.UIManagement
             Protected Overridable Sub Dispose(ByVal disposing As Boolean)
                 If Not Me.disposedValue Then
                     If disposing Then
-                        If Not connection Is Nothing Then
-                            If Not connection.State = ConnectionState.Closed Then
-                                connection.Close()
+                        If Not xlsConnection Is Nothing Then
+                            If Not xlsConnection.State = ConnectionState.Closed Then
+                                xlsConnection.Close()
                             End If
 
-                            connection.Dispose()
-                            connection = Nothing
+                            xlsConnection.Dispose()
+                            xlsConnection = Nothing
                         End If
                         If Not activityFileResultAdapter Is Nothing Then
                             activityFileResultAdapter.Dispose()

@@ -130,6 +130,8 @@ Public Class CheckWebServiceExistenceDialog
                 ' Built again on each run so it uses the credentials set by the latest Verify
                 ' click.
                 _requestManager = New CollectionModel.NodeFilter(Me._credentials, ActivityLogExport.RemotingRequestBuilder.BuildRequestName(), Policy, ForCreateWebApp, Me.FindForm())
+                _hasXPlicaServices = False
+                _isMigratorAgentRunning = False
                 _destinationWeb = _requestManager.ValidateWebApplication(_webURL, "", Nothing)
                 If Not (_destinationWeb Is Nothing) Then
                     Try
@@ -164,6 +166,10 @@ Public Class CheckWebServiceExistenceDialog
                         _isMigratorAgentRunning = False
                     Catch e2 As Exception
                         _isMigratorAgentRunning = False
+                    Finally
+                        If httpFactory IsNot Nothing Then
+                            httpFactory.Abort()
+                        End If
                     End Try
                 End If
             Catch webEx As __n9571a7e38acef1757c493517.ProcessException
@@ -324,6 +330,7 @@ Public Class CheckWebServiceExistenceDialog
     Private Sub ProfileManagerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
         Dim newProfileDialog As MetadataViewer.ProfileManagerForm = New MetadataViewer.ProfileManagerForm()
         newProfileDialog.ShowDialog(Me)
+        newProfileDialog.Dispose()
         Me.GetPorts()
     End Sub
     Private Sub ProfileList_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ProfileList.KeyPress

@@ -30,7 +30,9 @@ Public Class MappingView
         Me.InitializeComponent()
         ' The information icon is scaled to 16x16 to match the picture box that carries the
         ' user-option tooltip.
-        Me.imgSelectedSite.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using informationIcon As New System.Drawing.Icon(SystemIcons.Information, 16, 16)
+            Me.imgSelectedSite.Image = informationIcon.ToBitmap()
+        End Using
     End Sub
 
 #Region "IWizardViewTransition"
@@ -601,7 +603,7 @@ Public Class MappingView
                         Dim finfo As New FileInfo(file)
                         ' The file's own extension is stripped, e.g. "Sales.xml" gives "Sales".
                         ' Domain and user names strip SettingsFileExtentionConst instead.
-                        Dim name As String = finfo.Name.Replace(finfo.Extension, "")
+                        Dim name As String = System.IO.Path.GetFileNameWithoutExtension(finfo.Name)
                         permissionMappingCombo.Items.Add(name)
                     Next
                 End If
@@ -613,7 +615,7 @@ Public Class MappingView
                 If ListCreationOptionNames.Length > 0 Then
                     For Each file As String In ListCreationOptionNames
                         Dim finfo As New FileInfo(file)
-                        Dim name As String = finfo.Name.Replace(finfo.Extension, "")
+                        Dim name As String = System.IO.Path.GetFileNameWithoutExtension(finfo.Name)
                         listCreationCombo.Items.Add(name)
                     Next
                 End If

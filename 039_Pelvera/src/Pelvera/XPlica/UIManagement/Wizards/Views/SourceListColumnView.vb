@@ -29,8 +29,10 @@ Friend Class SourceListColumnView
 
         InitializeComponent()
 
-        UserDefinedColumnsPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
-        SelectedColumnsPictureBox.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
+        Using informationIcon As New System.Drawing.Icon(SystemIcons.Information, 16, 16)
+            UserDefinedColumnsPictureBox.Image = informationIcon.ToBitmap()
+            SelectedColumnsPictureBox.Image = informationIcon.ToBitmap()
+        End Using
     End Sub
 #End Region
 
@@ -310,9 +312,7 @@ Friend Class SourceListColumnView
                         Dim itemName As String
                         For Each file As String In files
                             Dim fileInfo As New System.IO.FileInfo(file)
-                            ' Replace removes every occurrence of the extension text, not only the
-                            ' suffix. For example, "a.x.x" becomes "a".
-                            itemName = fileInfo.Name.Replace(fileInfo.Extension, "")
+                            itemName = System.IO.Path.GetFileNameWithoutExtension(fileInfo.Name)
                             cmbColumnCreationSettings.Items.Add(itemName)
                         Next
                     End If
