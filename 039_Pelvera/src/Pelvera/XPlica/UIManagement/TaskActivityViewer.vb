@@ -184,7 +184,7 @@ Namespace Pelvera.XPlica.UIManagement
             AddHandler Me._erroredIgnoredActivityToolStripButton.CheckedChanged, New EventHandler(AddressOf Me.ViewErroredFilter_CheckedChanged)
             Me._errorActivityViewFilterToolStripCombo = DirectCast(DirectCast(Me._errorActivityView, Controls.IFilterableActivityPageView).ViewFilterControl, ToolStripComboBox)
             AddHandler Me._errorActivityViewFilterToolStripCombo.SelectedIndexChanged, New EventHandler(AddressOf Me.ErrorViewFilter_SelectedIndexChanged)
-            Me._errorActivityFilterToolStripCombo.SelectedIndex = 0
+            Me._errorActivityViewFilterToolStripCombo.SelectedIndex = 0
 
 
             Me._detailedErrorActivityFilterToolStripButton = DirectCast(DirectCast(Me._detailedActivityView, Controls.IFilterableActivityPageView).ErrorControl, ToolStripButton)
