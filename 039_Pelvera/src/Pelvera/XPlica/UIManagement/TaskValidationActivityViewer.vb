@@ -220,6 +220,7 @@ Namespace Pelvera.XPlica.UIManagement
                     viewGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                     GridView.ResizeGridView(viewGrid)
                     viewGrid.BackgroundColor = Color.FromKnownColor(KnownColor.Window)
+                    GridView.LockWindowUpdate(System.IntPtr.Zero)
                 Case ComponentBaseName.TaskMigrationSettingsViewName
                     viewGrid = Me._migrationSettingsActivityView.ContentView
 
