@@ -90,13 +90,14 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
                 ' returns False and stops the Finish.
                 If _taskSettings.IsScheduleTask Then
                     If System.String.IsNullOrEmpty(_taskSettings.ScheduleSettings.Password) Then
-                        Dim schedulePasswordDialog As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
-                        If schedulePasswordDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
-                            Me.Update()
-                            Return True
-                        Else
-                            Return False
-                        End If
+                        Using schedulePasswordDialog As New SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                            If schedulePasswordDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
+                                Me.Update()
+                                Return True
+                            Else
+                                Return False
+                            End If
+                        End Using
                     End If
                 Else
                     ' Turning the schedule off keeps the saved settings in line with
