@@ -137,6 +137,7 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                 ' Errors are logged, not rethrown, and MyBase.Load still runs in Finally.
                 Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(String.Empty, My.Resources.LOAD_DATAVIEW_ERROR_SOURCE, ex.Message)
             Finally
+                GridView.LockWindowUpdate(IntPtr.Zero)
                 MyBase.Load()
             End Try
         End Sub
