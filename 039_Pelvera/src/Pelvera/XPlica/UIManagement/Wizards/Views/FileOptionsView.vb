@@ -185,6 +185,7 @@ Friend Class FileOptionsView
                 additionalData.Add("Task Name", Resources.CurrentTask)
             End If
             additionalData.Add("Directory", Me._taskSettings.DestinationSite.UserContextName)
+            builder = New MacroBuilderDialog(additionalData)
             builder.CanResultBeEmpty = True
             builder.Text = ""
             builder.SetMacroHeaderTitle("Directory", Resources.ValuesFoundinTask)
