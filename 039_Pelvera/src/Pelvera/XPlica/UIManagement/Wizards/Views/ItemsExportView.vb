@@ -101,10 +101,10 @@ Public Class ItemsExportView
                 End If
             End If
             statusUpdater.CanCancel = True
+            _inventoryText = Resources._ItemsAvailable
             statusUpdater.StartProcess(Me, Resources._CalculateAllItemCount, source)
             ' Stores whatever _inventoryText holds once StartProcess returns. If the handler
-            ' failed, was cancelled or set nothing, this is the text left by an earlier count, or
-            ' the initial resource text.
+            ' failed, was cancelled or set nothing, this is the initial resource text.
             _taskSettings.ExportItems.Update(source, target, _inventoryText)
             ' Cleared after the count so that the folder and subsite counts run without a folder
             ' path.
@@ -179,7 +179,7 @@ Public Class ItemsExportView
                 ' FilterItemId. Each such row gets its filter flags set, plus a rule pair carrying
                 ' the dialog's settings if it has none yet.
                 For Each dr As DataRow In _taskSettings.ExportItems.ContentTable.Rows
-                    If dr.Item(Resources._FilterGroupId) <> rowEx.Item(Resources._FilterItemId) Then
+                    If dr.RowState = DataRowState.Deleted OrElse dr.Item(Resources._FilterGroupId) <> rowEx.Item(Resources._FilterItemId) Then
                         Continue For
                     Else
                         _taskSettings.ExportItems.Update(dr.Item(Resources._Source).ToString, dr.Item(Resources._Target).ToString, True, True)
@@ -610,14 +610,14 @@ Public Class ItemsExportView
             ' chosen. With an empty name the rows are still updated, but the mark is cleared.
             If applyAllMetadata AndAlso Not String.IsNullOrEmpty(filename) Then
                 For Each dr As DataRow In _taskSettings.ExportItems.ContentTable.Rows
-                    If dr.Item(Resources._FilterItemId) = rowEx.Item(Resources._FilterItemId) Then
+                    If dr.RowState <> DataRowState.Deleted AndAlso dr.Item(Resources._FilterItemId) = rowEx.Item(Resources._FilterItemId) Then
                         _taskSettings.ExportItems.Update(dr.Item(Resources._Source).ToString, dr.Item(Resources._Target).ToString, filename, sheet, dateFormat, timeFormat, applyAllMetadata)
                     End If
                 Next
                 DirectCast(ElementHost1.Child, RibbonLibrary.ExtListView).UpdateMetadataApplyAll(applyAllMetadata, CStr(rowEx.Item(Resources._FilterItemId)))
             ElseIf applyAllMetadata = True Then
                 For Each dr As DataRow In _taskSettings.ExportItems.ContentTable.Rows
-                    If dr.Item(Resources._FilterItemId) = rowEx.Item(Resources._FilterItemId) Then
+                    If dr.RowState <> DataRowState.Deleted AndAlso dr.Item(Resources._FilterItemId) = rowEx.Item(Resources._FilterItemId) Then
                         _taskSettings.ExportItems.Update(dr.Item(Resources._Source).ToString, dr.Item(Resources._Target).ToString, filename, sheet, dateFormat, timeFormat, applyAllMetadata)
                     End If
                 Next
