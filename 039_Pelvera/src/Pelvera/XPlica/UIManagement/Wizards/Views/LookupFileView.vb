@@ -147,6 +147,8 @@ Public Class LookupFileView
                 ' when such an error is set.
                 If GetError(txtFileName) = "" Then
                     ExtractMetadataFile()
+                Else
+                    cmdViewExtractedMetadata.Enabled = False
                 End If
                 InvalidateBatchFileAsMetadata()
             End If
