@@ -195,7 +195,7 @@ Friend Class PermissionsOptionsView
                 _taskSettings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.doNotUpdateIfAvailable
             End If
         Catch ex As Exception
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorMessage.FORMVIEW_SAVE_ERR, ErrorMessage.FORMVIEW_RENDINGOPTIONS_VIEW, ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorMessage.FORMVIEW_SAVE_ERR, ErrorMessage.PERMISSIONSOPTIONS_VIEW, ex.Message)
         Finally
             ' This runs even after a failure, so the base Save happens even if some fields were
             ' left unwritten.
