@@ -376,10 +376,12 @@ Partial Class TaskSettingsView
         '
         Me.nudMonthDay.Location = New System.Drawing.Point(64, 24)
         Me.nudMonthDay.Maximum = New Decimal(New Integer() {31, 0, 0, 0})
+        Me.nudMonthDay.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.nudMonthDay.Name = "nudMonthDay"
         Me.nudMonthDay.Size = New System.Drawing.Size(56, 20)
         Me.nudMonthDay.TabIndex = 1
         Me.nudMonthDay.Tag = "Startup_Options.htm|Startup_Options_nud"
+        Me.nudMonthDay.Value = New Decimal(New Integer() {1, 0, 0, 0})
         '
         'optDay
         '
