@@ -600,18 +600,21 @@ Friend Class WebPageSettingsView
         If Not _tasksettings.ExcludeManager.doesCustomized Then
             _tasksettings.AddExclusionList()
         End If
-        Dim expForm As New ExclusionList(Exporting.Model.ElementType.Feature, _tasksettings)
-        expForm.ShowDialog()
+        Using expForm As New ExclusionList(Exporting.Model.ElementType.Feature, _tasksettings)
+            expForm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub ViewExclusionButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewExclusionButton.Click
-        Dim expForm As New ExclusionList(Exporting.Model.ElementType.Views, _tasksettings)
-        expForm.ShowDialog()
+        Using expForm As New ExclusionList(Exporting.Model.ElementType.Views, _tasksettings)
+            expForm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub ColumnExclusionButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColumnExclusionButton.Click
-        Dim expForm As New ExclusionList(Exporting.Model.ElementType.Column, _tasksettings)
-        expForm.ShowDialog()
+        Using expForm As New ExclusionList(Exporting.Model.ElementType.Column, _tasksettings)
+            expForm.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>
