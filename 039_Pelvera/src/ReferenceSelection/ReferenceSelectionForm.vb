@@ -55,6 +55,8 @@ Partial Public Class ReferenceSelectionForm
             selectionDialog.ShowDialog()
         Catch ex As Exception
             AppHost.GetInstance().WriteToLog(Me.Name, "SelectedUrlButton_Click", ex.Message)
+        Finally
+            If selectionDialog IsNot Nothing Then selectionDialog.Dispose()
         End Try
     End Sub
 
@@ -87,7 +89,8 @@ Partial Public Class ReferenceSelectionForm
             If Me.ListUrlTextBox.Tag <> Me.ListUrlTextBox.Text AndAlso DoesListExist() Then
                 Me.listTask.StartTask(Me, AppConstants.ListURL_PropertyName, Nothing)
             End If
-            PopulateListFields()
+            Me.OkButton.Enabled = (Me.AvailableFieldsListBox.Items.Count > 0)
+            Me.SetReferenceButton.Enabled = (Me.AvailableFieldsListBox.Items.Count > 0)
         End If
     End Sub
 
@@ -190,11 +193,11 @@ Partial Public Class ReferenceSelectionForm
     Private Sub SetReferenceColumn()
         Dim sFieldName As String = String.Empty
         ' Each selected name is followed by ';' in the order SelectedItems returns, so selecting
-        ' Author and Title gives "Author;Title;".
+        ' Author and Title builds "Author;Title;" before the trailing ';' is trimmed.
         For Each sName As String In Me.AvailableFieldsListBox.SelectedItems
             sFieldName = sFieldName & sName & ";"
         Next
-        Me.ReferenceFieldTextBox.Text = sFieldName.TrimEnd(","c)
+        Me.ReferenceFieldTextBox.Text = sFieldName.TrimEnd(";"c)
         Me._referenceUrls = Me.ReferenceFieldTextBox.Text
     End Sub
 
@@ -227,7 +230,7 @@ Partial Public Class ReferenceSelectionForm
                     For Each item As ReferenceItem In Me.listData.GetItems()
                         Me.AvailableFieldsListBox.Items.Add(item.GetDisplayName())
                     Next
-                    Me.AvailableFieldsListBox.SelectedIndex = 0
+                    If Me.AvailableFieldsListBox.Items.Count > 0 Then Me.AvailableFieldsListBox.SelectedIndex = 0
                 End If
             End If
         Catch ex As RemoteException
