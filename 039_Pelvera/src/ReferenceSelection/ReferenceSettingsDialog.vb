@@ -471,6 +471,7 @@ Partial Public Class ReferenceSettingsDialog
                     Me.SWwCbZ = CType(response, RemoteListResultWithFields)
                     Me.currentList = Me.SWwCbZ.GetList()
                 Case Else
+                    Me.currentList = Nothing
                     MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
                                     AppHost.GetErrorLogWriter().ProductName, _
                                     MessageBoxButtons.OK, _
