@@ -15,9 +15,11 @@ Partial Public Class TaskWizardForm
     End Sub
 
     Private Sub TaskCancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TaskCancelButton.Click
-        ' The cancel result is only set here when the current view allows cancelling.
+        ' The cancel result is only kept when the current view allows cancelling.
         If Navigator.CanCancel() Then
             Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Else
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
         End If
     End Sub
 
