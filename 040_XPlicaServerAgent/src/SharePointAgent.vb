@@ -70,7 +70,8 @@ Public Class SharePointAgent
             If (migrationStatusGuide.ContainsKey(uId)) Then
                 msg = migrationStatusGuide.Item(uId)
             Else
-                migrationStatusGuide.Add(uId, "Error: No export process is identified...")
+                msg = "Error: No export process is identified..."
+                migrationStatusGuide.Add(uId, msg)
             End If
         Catch ex As Exception
             msg = ex.InnerException.ToString + Environment.NewLine + ex.StackTrace
@@ -145,7 +146,7 @@ Public Class SharePointAgent
         Try
             Return Getpassword(encryptedPassword, "PASSPHRASE_PLACEHOLDER", "SALT_PLACEHOLDER", 1000, "IV_PLACEHOLDER16", 256)
         Catch ex As Exception
-            Return "DError: " & ex.Message
+            Throw New CryptographicException("DError: " & ex.Message, ex)
         End Try
     End Function
 

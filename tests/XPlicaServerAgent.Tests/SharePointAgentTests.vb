@@ -22,8 +22,8 @@ Public Class SharePointAgentTests
 
     <Fact>
     Public Sub AgentStartsAndAnswersOnSPHost()
-        ' The migrator UI probes the agent with this call.
-        Assert.Equal("Updated", agent.CreateClient().UpdateUserNameAndPassword("XPLICA", "", ""))
+        ' The migrator UI probes the agent with this call; its empty password is no encrypted one.
+        Assert.StartsWith("DError: ", agent.CreateClient().UpdateUserNameAndPassword("XPLICA", "", ""))
     End Sub
 
     <Fact>
@@ -46,11 +46,11 @@ Public Class SharePointAgentTests
     End Sub
 
     <Fact>
-    Public Sub UnknownRequestIsReportedAsSuchFromTheSecondRead()
+    Public Sub UnknownRequestIsReportedAsSuch()
         Dim client As ISharePointAgent = agent.CreateClient()
         Dim id As String = Guid.NewGuid().ToString()
 
-        Assert.Equal(String.Empty, client.GetExportRequestMessage(id))
+        Assert.Equal("Error: No export process is identified...", client.GetExportRequestMessage(id))
         Assert.Equal("Error: No export process is identified...", client.GetExportRequestMessage(id))
         Assert.False(client.UpdateExportRequest(Guid.NewGuid().ToString(), "anything"))
     End Sub
@@ -99,7 +99,7 @@ Public Class SharePointAgentTests
         Assert.InRange(imported, 0, 299)
         Threading.Thread.Sleep(2000)
         Assert.Equal(imported, If(Directory.Exists(Path.Combine(target, "Documents")), Directory.GetFiles(Path.Combine(target, "Documents")).Length, 0))
-        Assert.Equal(String.Empty, agent.CreateClient().GetExportRequestMessage(id))
+        Assert.Equal("Error: No export process is identified...", agent.CreateClient().GetExportRequestMessage(id))
     End Sub
 
     <Fact>
