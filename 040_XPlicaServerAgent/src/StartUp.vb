@@ -108,7 +108,7 @@ Module StartUp
         Dim initializeLogFileSuccess As Boolean = False
         Try
             Dim XMLConfigPath As String = Path.Combine(Application.StartupPath, "XPlicaBulkMigratorAgentConfig.xml")
-            Dim pszPath As New System.Text.StringBuilder()
+            Dim pszPath As New System.Text.StringBuilder(260)
             Dim Flags As Int32
             Flags = &H2E
             Dim processPath As IntPtr
