@@ -137,7 +137,7 @@ Public Class XPlicaSPServerAgent
             End If
             e.Cancel = True
         Catch ex As Exception
-            MessageBox.Show(ex.InnerException.ToString, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(If(ex.InnerException, ex).ToString, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             lblStatus.Text = "Service started"
             StatusPicBox.Image = My.Resources.Available
         End Try
@@ -166,7 +166,7 @@ Public Class XPlicaSPServerAgent
                 End If
             End If
         Catch ex As Exception
-            MessageBox.Show(ex.InnerException.ToString, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(If(ex.InnerException, ex).ToString, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             ActionLogger.WriteToLog("XPlicaServerAgent", "stopRunningWithoutAlert", ex.Message)
             ' If Close throws, the UI is set back to the started state, because the host may still
             ' be listening.
@@ -290,7 +290,7 @@ Public Class XPlicaSPServerAgent
             notifyIcon.Visible = False
         Else
             notifyIcon.Visible = True
-            notifyIcon.BalloonTipText = "Service is started."
+            notifyIcon.BalloonTipText = If(serviceRunning, "Service is started.", "Service is stopped.")
             notifyIcon.ShowBalloonTip(3000)
         End If
     End Sub
