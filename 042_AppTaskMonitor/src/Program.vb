@@ -177,7 +177,7 @@ Module AppBootstrap
                             End If
                         ElseIf SourceUserOverride <> String.Empty Then
                             If SettingsStore.SplitUserName(SourceUserOverride, userName, domain) Then
-                                SourceCredentials = New NetworkCredential(userName, SourcePassword, domain)
+                                SourceCredentials = New NetworkCredential(userName, SourcePasswordOverride, domain)
                             Else
                                 LoggerFactory.GetLogger().WriteToLog(StringTable.CredentialLogText(), StringTable.MainLogText(), StringTable.InvalidUserText(), SourceUserName)
                                 TaskNeedsToBerun = False
@@ -202,7 +202,7 @@ Module AppBootstrap
                             End If
                         ElseIf SourceUserOverride <> String.Empty Then
                             If SettingsStore.SplitUserName(SourceUserOverride, userName, domain) Then
-                                DestinationCredentials = New NetworkCredential(userName, DestinationPassword, domain)
+                                DestinationCredentials = New NetworkCredential(userName, SourcePasswordOverride, domain)
                             Else
                                 LoggerFactory.GetLogger().WriteToLog(StringTable.CredentialLogText(), StringTable.MainLogText(), StringTable.InvalidUserText(), DestinationUserName)
                                 TaskNeedsToBerun = False
