@@ -148,7 +148,7 @@ Namespace Pelvera.XPlica.UIManagement
 
             Me._errorActivityViewFilterToolStripCombo = DirectCast(Me._errorActivityView, IFilterableActivityPageView).ViewFilterControl
             AddHandler Me._errorActivityViewFilterToolStripCombo.SelectedIndexChanged, AddressOf Me.ErrorViewFilter_SelectedIndexChanged
-            Me._errorActivityFilterToolStripCombo.SelectedIndex = 0
+            Me._errorActivityViewFilterToolStripCombo.SelectedIndex = 0
 
             'DetailedActivitylog
             Me._detailedErrorActivityFilterToolStripButton = DirectCast(Me._detailedActivityView, IFilterableActivityPageView).ErrorControl
