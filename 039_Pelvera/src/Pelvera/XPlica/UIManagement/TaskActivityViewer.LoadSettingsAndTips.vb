@@ -339,6 +339,8 @@ Namespace Pelvera.XPlica.UIManagement
 		''' pageViewName is passed only to the base.
 		''' </summary>
 		Public Overrides Sub Serialize(ByVal pageViewName As String, ByVal fileName As String)
+			' A cancel requested during an earlier load or save does not stop this one.
+			_cancelLoad = False
 			MyBase.Serialize(pageViewName, fileName)
 			SaveResult(fileName)
 		End Sub

@@ -143,8 +143,9 @@ Namespace Pelvera.XPlica.UIManagement
                         ' counted rows runs the loop twice. The first pass leaves 4465 and reads
                         ' 65535 rows, and the second pass sets it to 0 and reads the rest. From the
                         ' second pass on, the previous page is written first and the table is
-                        ' cleared back to the header row.
-                        While totalCount > 0
+                        ' cleared back to the header row. A cancel ends the loop, and the rows of
+                        ' the page read so far are written below.
+                        While totalCount > 0 AndAlso Not _cancelLoad
                             If totalCount >= 65535 Then
                                 totalCount -= 65535
                                 pageCount = pageCount + 1
@@ -361,7 +362,7 @@ Namespace Pelvera.XPlica.UIManagement
                     Try
 
 
-                        While totalCount > 0
+                        While totalCount > 0 AndAlso Not _cancelLoad
                             If totalCount >= 65535 Then
                                 totalCount -= 65535
                                 pageCount = pageCount + 1

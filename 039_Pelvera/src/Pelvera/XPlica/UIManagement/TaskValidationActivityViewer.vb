@@ -397,6 +397,8 @@ Namespace Pelvera.XPlica.UIManagement
         ''' The base serialization runs first; SaveResult then builds the workbook from fileName.
         ''' </summary>
         Public Overrides Sub Serialize(ByVal pageViewName As String, ByVal fileName As String)
+            ' A cancel requested during an earlier load or save does not stop this one.
+            Me._cancelLoad = False
             MyBase.Serialize(pageViewName, fileName)
             SaveResult(fileName)
         End Sub
