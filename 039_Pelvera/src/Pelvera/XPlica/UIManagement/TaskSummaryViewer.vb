@@ -1089,8 +1089,8 @@ Namespace Pelvera.XPlica.UIManagement
             Dim TableCreated As Boolean = False
             If taskSettings.Lookup.ColumnMappingTemplate <> String.Empty Then
                 ' Writes folder details, then file details, then a column table when the template
-                ' maps columns. The Finally below closes one table and paragraph once any of them
-                ' has set TableCreated.
+                ' maps columns. Each table is closed before the next one opens, and the Finally
+                ' below closes the last one once TableCreated is set.
                 Try
                     'Retrieving the Column Mapping Template
                     Dim mapping As MappingSettings = MappingSettings.CreateInstance(taskSettings.Lookup.ColumnMappingTemplate, False)
@@ -1747,7 +1747,7 @@ Namespace Pelvera.XPlica.UIManagement
                             If mappedUserTemplate = My.Resources.Column Then
                                 If Not DBNull.Value.Equals(itemRow(My.Resources.ColumnTemplate)) Then
                                     columnMapping = itemRow(My.Resources.ColumnTemplate).ToString
-                                    AddTableRow(My.Resources.ColumnMappingTemplate + " <" + sourceUrl + "> ", columnMapping, False, False)
+                                    AddTableRow(My.Resources.ColumnMappingTemplate + " &lt;" + sourceUrl + "&gt; ", columnMapping, False, False)
                                 End If
                                 ' The item's flags are written onto settings.SiteOptions and then
                                 ' read back, so after the loop SiteOptions holds the values of the
@@ -1769,7 +1769,7 @@ Namespace Pelvera.XPlica.UIManagement
                             ElseIf mappedUserTemplate = My.Resources.ListName OrElse mappedUserTemplate = My.Resources.ListName2013 Then
                                 If Not DBNull.Value.Equals(itemRow(My.Resources.ColumnTemplate)) Then
                                     columnMapping = itemRow(My.Resources.ColumnTemplate).ToString
-                                    AddTableRow(My.Resources.ColumnMappingTemplate + " <" + sourceUrl + "> ", columnMapping, False, False)
+                                    AddTableRow(My.Resources.ColumnMappingTemplate + " &lt;" + sourceUrl + "&gt; ", columnMapping, False, False)
                                 End If
                                 settings.SiteOptions.ReplaceAvailableList = Convert.ToBoolean(itemRow(My.Resources.OverWriteSite))
                                 If settings.SiteOptions.ReplaceAvailableList Then
@@ -1780,7 +1780,7 @@ Namespace Pelvera.XPlica.UIManagement
                             ElseIf mappedUserTemplate = My.Resources.DefaultList Then
                                 If Not DBNull.Value.Equals(itemRow(My.Resources.ColumnTemplate)) Then
                                     columnMapping = itemRow(My.Resources.ColumnTemplate).ToString
-                                    AddTableRow(My.Resources.ColumnMappingTemplate + " <" + sourceUrl + "> ", columnMapping, False, False)
+                                    AddTableRow(My.Resources.ColumnMappingTemplate + " &lt;" + sourceUrl + "&gt; ", columnMapping, False, False)
                                 End If
                             ElseIf mappedUserTemplate = My.Resources.DefinebyFilepathmapping Then
                                 'do nothing
@@ -1882,7 +1882,7 @@ Namespace Pelvera.XPlica.UIManagement
                                     ' The row label is the Site resource, then the item's source
                                     ' URL, then QuoteCharacter.
                                     Dim siterulevalue As String = My.Resources.Site + row(My.Resources.FileKey).ToString + My.Resources.QuoteCharacter
-                                    If r.WebRuleSettings.MigrateIfRuleSatisfied = True And r.WebMetadataRules.Count > 0 Then
+                                    If r.WebRuleSettings.ApplyMigrationCondition = True And r.WebMetadataRules.Count > 0 Then
                                         AddTableRow(siterulevalue, My.Resources.IfRules, False, False)
                                         Dim WebMetadatarulor As New System.Text.StringBuilder
                                         Dim rule As MigrationRules
@@ -1918,8 +1918,10 @@ Namespace Pelvera.XPlica.UIManagement
             Catch ex As Exception
                 ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.MigrationRulesText, ex.Message)
             Finally
-                EndTable()
-                EndParagraph()
+                If settings.TaskType = My.Resources.MigrationTaskTypeName OrElse settings.WebRuleSettings IsNot Nothing Then
+                    EndTable()
+                    EndParagraph()
+                End If
             End Try
         End Sub
 
@@ -1963,7 +1965,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 If [String].Equals(r.source, row(My.Resources.FileKey).ToString, StringComparison.CurrentCultureIgnoreCase) AndAlso [String].Equals(r.target, row(My.Resources.FolderKey).ToString, StringComparison.CurrentCultureIgnoreCase) Then
                                     bApplyRule = True
                                     Dim listrulevalue As String = My.Resources.Site + row(My.Resources.FileKey).ToString + My.Resources.QuoteCharacter
-                                    If r.ListRuleSettings.MigrateIfRuleSatisfied = True And r.ListMetadataRules.Count > 0 Then
+                                    If r.ListRuleSettings.ApplyMigrationCondition = True And r.ListMetadataRules.Count > 0 Then
                                         AddTableRow(listrulevalue, My.Resources.IfRules, False, False)
                                         Dim ListMetadatarulor As New System.Text.StringBuilder
                                         Dim rule As MigrationRules
@@ -1997,8 +1999,10 @@ Namespace Pelvera.XPlica.UIManagement
             Catch ex As Exception
                 ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.ListMigrationRules, ex.Message)
             Finally
-                EndTable()
-                EndParagraph()
+                If settings.TaskType = My.Resources.MigrationTaskTypeName OrElse settings.ListRuleSettings IsNot Nothing Then
+                    EndTable()
+                    EndParagraph()
+                End If
             End Try
         End Sub
 
@@ -2044,7 +2048,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 If [String].Equals(r.source, row(My.Resources.FileKey).ToString, StringComparison.CurrentCultureIgnoreCase) AndAlso [String].Equals(r.target, row(My.Resources.FolderKey).ToString, StringComparison.CurrentCultureIgnoreCase) Then
                                     bApplyRule = True
                                     Dim siterulevalue As String = My.Resources.Site + row(My.Resources.FileKey).ToString + My.Resources.QuoteCharacter
-                                    If r.FolderRuleSettings.MigrateIfRuleSatisfied = True And r.FolderMetadataRules.Count > 0 Then
+                                    If r.FolderRuleSettings.ApplyMigrationCondition = True And r.FolderMetadataRules.Count > 0 Then
                                         AddTableRow(siterulevalue, My.Resources.IfRules, False, False)
                                         Dim webMetadatarulor As New System.Text.StringBuilder
                                         Dim rule As MigrationRules
@@ -2078,8 +2082,10 @@ Namespace Pelvera.XPlica.UIManagement
             Catch ex As Exception
                 ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.ListMigrationRules, ex.Message)
             Finally
-                EndTable()
-                EndParagraph()
+                If settings.TaskType = My.Resources.MigrationTaskTypeName OrElse settings.FolderRuleSettings IsNot Nothing Then
+                    EndTable()
+                    EndParagraph()
+                End If
             End Try
         End Sub
 
@@ -2124,7 +2130,7 @@ Namespace Pelvera.XPlica.UIManagement
                                 If [String].Equals(r.source, row(My.Resources.FileKey).ToString, StringComparison.CurrentCultureIgnoreCase) AndAlso [String].Equals(r.target, row(My.Resources.FolderKey).ToString, StringComparison.CurrentCultureIgnoreCase) Then
                                     bApplyRule = True
                                     Dim siterulevalue As String = My.Resources.Site + row(My.Resources.FileKey).ToString + My.Resources.QuoteCharacter
-                                    If r.ItemRuleSettings.MigrateIfRuleSatisfied = True And r.ItemMetadataRules.Count > 0 Then
+                                    If r.ItemRuleSettings.ApplyMigrationCondition = True And r.ItemMetadataRules.Count > 0 Then
                                         AddTableRow(siterulevalue, My.Resources.IfRules, False, False)
                                         Dim ItemMetadatarulor As New System.Text.StringBuilder
                                         Dim rule As MigrationRules
@@ -2158,8 +2164,10 @@ Namespace Pelvera.XPlica.UIManagement
             Catch ex As Exception
                 ActiveErrorLogWriter.WriteToLog(My.Resources.UIExceptionSource, My.Resources.ListMigrationRules, ex.Message)
             Finally
-                EndTable()
-                EndParagraph()
+                If settings.TaskType = My.Resources.MigrationTaskTypeName OrElse settings.ItemRuleSettings IsNot Nothing Then
+                    EndTable()
+                    EndParagraph()
+                End If
             End Try
         End Sub
 
