@@ -1893,8 +1893,10 @@ Namespace ActivityLogExport
             Catch ex As Exception
                 Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hnz(), ex.Message)
             Finally
-                EndTable()
-                EndSection()
+                If Not varTask.WebRuleSettings Is Nothing Then
+                    EndTable()
+                    EndSection()
+                End If
             End Try
 
         End Sub
@@ -1935,8 +1937,10 @@ Namespace ActivityLogExport
             Catch ex As Exception
                 Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hnl(), ex.Message)
             Finally
-                EndTable()
-                EndSection()
+                If Not varTask.ListRuleSettings Is Nothing Then
+                    EndTable()
+                    EndSection()
+                End If
             End Try
 
         End Sub
@@ -1975,8 +1979,10 @@ Namespace ActivityLogExport
             Catch ex As Exception
                 Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hnl(), ex.Message)
             Finally
-                EndTable()
-                EndSection()
+                If Not varTask.FolderRuleSettings Is Nothing Then
+                    EndTable()
+                    EndSection()
+                End If
             End Try
 
 
@@ -2017,8 +2023,10 @@ Namespace ActivityLogExport
             Catch ex As Exception
                 Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.hmk(), ExportWizard.Strings2.hnl(), ex.Message)
             Finally
-                EndTable()
-                EndSection()
+                If Not varTask.ItemRuleSettings Is Nothing Then
+                    EndTable()
+                    EndSection()
+                End If
             End Try
 
         End Sub
