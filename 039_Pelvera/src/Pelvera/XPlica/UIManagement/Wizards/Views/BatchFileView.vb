@@ -279,12 +279,12 @@ Public Class BatchFileView
             If _taskSettings.BatchOptions.BatchSheetName <> "" Then
                 If Me.cboSheetName.Items.Count > 0 Then
                     ' FindStringExact is a case-insensitive whole-name match that returns -1 when
-                    ' nothing matches, which takes the Else branch and selects the first item.
-                    If cboSheetName.FindStringExact(_taskSettings.BatchOptions.BatchSheetName) >= 0 Then
-                        cboSheetName.Text = _taskSettings.BatchOptions.BatchSheetName
-                    Else
-                        cboSheetName.SelectedIndex = 0
+                    ' nothing matches. A name missing from the list, as a sheet typed through the
+                    ' hidden-sheet button, is added to it, as that button does.
+                    If cboSheetName.FindStringExact(_taskSettings.BatchOptions.BatchSheetName) < 0 Then
+                        cboSheetName.Items.Add(_taskSettings.BatchOptions.BatchSheetName)
                     End If
+                    cboSheetName.Text = _taskSettings.BatchOptions.BatchSheetName
                 End If
             End If
 
