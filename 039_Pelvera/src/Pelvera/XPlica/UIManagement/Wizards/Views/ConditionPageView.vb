@@ -200,7 +200,9 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                         If Not _taskSettings.WebRuleSettings.MigrateIfRuleSatisfied Then WebConditionListBox.Items.Add(New RuleInfo(String.Empty, String.Empty))
                         count = 0
                         For Each migrationRule As MigrationRules In _taskSettings.WebMetadataRules
-                            WebConditionListBox.Items.Add(New RuleInfo(migrationRule.DisplayRule, migrationRule.InternalRule))
+                            Dim ruleInfoDTO As New RuleInfo(migrationRule.DisplayRule, migrationRule.InternalRule)
+                            If Not migrationRule.SubRules Is Nothing Then ruleInfoDTO.SubRule = New SubRuleInfo(migrationRule.SubRules.DisplayName, migrationRule.SubRules.InternalName, migrationRule.SubRules.Operator, migrationRule.SubRules.Value, migrationRule.SubRules.Type, migrationRule.SubRules.Relation)
+                            WebConditionListBox.Items.Add(ruleInfoDTO)
                             count += 1
                         Next
                     End If
@@ -226,7 +228,9 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                         If Not _taskSettings.ListRuleSettings.MigrateIfRuleSatisfied Then ListConditionListBox.Items.Add(New RuleInfo(String.Empty, String.Empty))
                         count = 0
                         For Each migrationRule As MigrationRules In _taskSettings.ListMetadataRules
-                            ListConditionListBox.Items.Add(New RuleInfo(migrationRule.DisplayRule, migrationRule.InternalRule))
+                            Dim ruleInfoDTO As New RuleInfo(migrationRule.DisplayRule, migrationRule.InternalRule)
+                            If Not migrationRule.SubRules Is Nothing Then ruleInfoDTO.SubRule = New SubRuleInfo(migrationRule.SubRules.DisplayName, migrationRule.SubRules.InternalName, migrationRule.SubRules.Operator, migrationRule.SubRules.Value, migrationRule.SubRules.Type, migrationRule.SubRules.Relation)
+                            ListConditionListBox.Items.Add(ruleInfoDTO)
                             count += 1
                         Next
                     End If
@@ -464,12 +468,13 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
             Else
                 ' Cancel leaves the current query and the view unchanged. On OK the text box
                 ' replaces the list box for this level.
-                Dim listDialog As New SiteConditions(_taskSettings)
-                If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    tbSiteQuery.Visible = True
-                    WebConditionListBox.Visible = False
-                    tbSiteQuery.Text = listDialog.Query
-                End If
+                Using listDialog As New SiteConditions(_taskSettings)
+                    If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                        tbSiteQuery.Visible = True
+                        WebConditionListBox.Visible = False
+                        tbSiteQuery.Text = listDialog.Query
+                    End If
+                End Using
             End If
 
         End Sub
@@ -505,12 +510,13 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ba.bqz(), ba.brd(), ex.Message)
                 End Try
             Else
-                Dim listDialog As New ListConditionDialog(_taskSettings)
-                If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    tbListQuery.Visible = True
-                    ListConditionListBox.Visible = False
-                    tbListQuery.Text = listDialog.Query
-                End If
+                Using listDialog As New ListConditionDialog(_taskSettings)
+                    If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                        tbListQuery.Visible = True
+                        ListConditionListBox.Visible = False
+                        tbListQuery.Text = listDialog.Query
+                    End If
+                End Using
             End If
 
         End Sub
@@ -544,12 +550,13 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
             Else
                 ' True selects the folder form of BuildConditionDialog. The item handler passes
                 ' False.
-                Dim listDialog As New BuildConditionDialog(True, _taskSettings)
-                If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    tbFolderQuery.Visible = True
-                    FolderConditionListBox.Visible = False
-                    tbFolderQuery.Text = listDialog.Query
-                End If
+                Using listDialog As New BuildConditionDialog(True, _taskSettings)
+                    If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                        tbFolderQuery.Visible = True
+                        FolderConditionListBox.Visible = False
+                        tbFolderQuery.Text = listDialog.Query
+                    End If
+                End Using
             End If
         End Sub
         Private Sub ItemRuleButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ItemRuleButton.Click
@@ -582,12 +589,13 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ba.bqv(), ba.bqw(), ex.Message)
                 End Try
             Else
-                Dim listDialog As New BuildConditionDialog(False, _taskSettings)
-                If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    tbItemQuery.Visible = True
-                    ItemConditionListBox.Visible = False
-                    tbItemQuery.Text = listDialog.Query
-                End If
+                Using listDialog As New BuildConditionDialog(False, _taskSettings)
+                    If listDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                        tbItemQuery.Visible = True
+                        ItemConditionListBox.Visible = False
+                        tbItemQuery.Text = listDialog.Query
+                    End If
+                End Using
             End If
 
         End Sub
