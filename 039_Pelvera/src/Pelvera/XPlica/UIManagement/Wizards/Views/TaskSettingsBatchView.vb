@@ -400,15 +400,16 @@ Partial Public Class TaskSettingsBatchView
                 ' The dialog edits _taskSettings.ScheduleSettings directly. OK saves the page
                 ' through Update and returns at once, so the batch-subtask step below is not run
                 ' on this path. Cancel fails validation.
-                Dim spd As New Pelvera.Dockit.UIManagement.Dialogs.SchedulePasswordDialog(_taskSettings.ScheduleSettings)
+                Using spd As New Pelvera.Dockit.UIManagement.Dialogs.SchedulePasswordDialog(_taskSettings.ScheduleSettings)
 
-                If spd.ShowDialog(FindForm()) = DialogResult.OK Then
-                    IsDirty = True
-                    Update()
-                    Return True
-                Else
-                    Return False
-                End If
+                    If spd.ShowDialog(FindForm()) = DialogResult.OK Then
+                        IsDirty = True
+                        Update()
+                        Return True
+                    Else
+                        Return False
+                    End If
+                End Using
             End If
         End If
         ' Batch subtasks never continue past warnings. Update applies the same rule, so it holds
