@@ -931,6 +931,7 @@ Partial Public Class TaskSettingsBatchView
         ' UpdateView runs after the credential controls are filled. It replaces _taskSettings with
         ' Navigator.TaskSettings on its first pass.
         UpdateView()
+        GridView.LockWindowUpdate(IntPtr.Zero)
     End Sub
 
     Public Overrides Function Validate() As Boolean
