@@ -157,6 +157,24 @@ Public Class TaskWizardTests
         End Using
     End Sub
 
+    ' Job 2 (conditions page): a site rule with a sub-rule keeps it when the page loads and saves in advanced mode.
+    <Fact>
+    Public Sub ConditionPageKeepsTheSubRuleOfASiteRule()
+        Dim settings As New TaskSettings()
+        settings.IsBasicFilter = False
+        Dim rule As New MigrationRules("Title equals A", "Title|Eq|A")
+        rule.SubRules = New MetadataSubRules With {.DisplayName = "Modified", .InternalName = "Modified", .Operator = "Eq", .Value = "2020-01-02", .Type = "DateTime", .Relation = "And"}
+        settings.WebMetadataRules.Add(rule)
+        Using page As New Wizards.Views.ConditionPageView("Conditions", settings)
+            page.Load()
+            page.Save()
+        End Using
+
+        Dim saved As MetadataSubRules = Assert.Single(settings.WebMetadataRules).SubRules
+        Assert.NotNull(saved)
+        Assert.Equal("2020-01-02", saved.Value)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
         Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)
