@@ -83,6 +83,56 @@ Public Class TaskWizardTests
         Assert.Equal("TEST\target-admin", saved.DestinationSite.UserContextName)
     End Sub
 
+    ' Job 2 (batch task): reopened, the batch file page keeps the saved sheet of the workbook that its sheet list lacks
+    ' (a name typed through the hidden-sheet button) and saves it back, not the workbook's first sheet.
+    <Fact>
+    Public Sub EditingABatchTaskKeepsASheetTheSheetListLacks()
+        ' The page takes a file for a workbook by its extension, a placeholder of the string table (039's
+        ' Added/ClassConstants.Wizards.vb): the workbook's name ends with it.
+        Dim workbook As String = Path.Combine(_folder, "batch.ExcelFileExtensionXLSX")
+        Directory.CreateDirectory(_folder)
+        Dim table As New DataTable()
+        table.Columns.Add("SourcePath")
+        table.Columns.Add("DestinationPath")
+        table.Rows.Add("SourcePath", "DestinationPath")
+        table.Rows.Add("http://src/sites/a/Docs", "http://dst/sites/a/Docs")
+        Pelvera.Windows.Application.Data.OpenXmlManager.Write(workbook, "Lists", table)
+        Dim saved As TaskSettings = TaskSettings.CreateInstance("BatchJob5", "BatchTask")
+        saved.BatchOptions.BatchFileName = workbook
+        saved.BatchOptions.BatchSheetName = "Archive"
+        Assert.True(saved.Save(True, True, False))
+
+        Dim manager As New TaskWizardManager With {.TaskName = "BatchJob5", .TaskType = "BatchTask", .IsNewTask = False}
+        Dim wizard As New Wizards.LibraryTaskWizard()
+        Dim sheet As String
+        ' The page's extraction of the sheet (ExtractBatchFile) reports that the workbook has no such sheet; this timer
+        ' answers its message.
+        Dim messageTimer As New Timer With {.Interval = 300}
+        AddHandler messageTimer.Tick, Sub()
+                                          Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                          If box IsNot Nothing Then box.Controls.OfType(Of Button)().First().PerformClick()
+                                      End Sub
+        Try
+            wizard.WizardBaseObject = manager
+            messageTimer.Start()
+            wizard.Show()
+            messageTimer.Dispose()
+            Dim page As Wizards.Views.BatchFileView = wizard.Controls.Find("ContainerPanel", True)(0).Controls.OfType(Of Wizards.Views.BatchFileView)().Single()
+            sheet = wizard.Controls.Find("cboSheetName", True)(0).Text
+            page.Save()
+        Finally
+            Try
+                wizard.Dispose()
+            Catch ex As ArgumentException
+                ' Mono's ComboBox disposal measures its text with a disposed font (as BatchTaskJobTests notes).
+            End Try
+            Application.DoEvents()
+        End Try
+
+        Assert.Equal("Archive", sheet)
+        Assert.Equal("Archive", CType(wizard.Navigator, ITaskContext).TaskSettings.BatchOptions.BatchSheetName)
+    End Sub
+
     ' Job 2 (default task) from the start: a saved task reopened shows each stored account with its password box as
     ' loaded; Next keeps the password of the account left so and saves the one typed anew, where 042's run reads them.
     <Fact>
