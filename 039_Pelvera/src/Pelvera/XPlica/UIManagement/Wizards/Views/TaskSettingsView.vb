@@ -1536,7 +1536,7 @@ Public Class TaskSettingsView
                 Dim myBrush As Brush = System.Drawing.SystemBrushes.WindowText
                 e.Graphics.DrawString(info.Name, Me.Font, myBrush, r.X + r.Width + 5, e.Bounds.Y + ((e.Bounds.Height() - Me.Font.Height()) / 2))
 
-                If (e.State & DrawItemState.Focus = 0) Then
+                If ((e.State And DrawItemState.Focus) = DrawItemState.Focus) Then
                     e.DrawFocusRectangle()
                 End If
             End If
