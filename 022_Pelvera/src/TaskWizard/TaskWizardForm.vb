@@ -53,7 +53,7 @@ Partial Public Class TaskWizardForm
 
     Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TaskCancelButton.Click
         ' A view that refuses cancelling keeps the dialog open.
-        If Me.Navigator.CanCancel() = True Then Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        If Me.Navigator.CanCancel() = True Then Me.DialogResult = Windows.Forms.DialogResult.Cancel Else Me.DialogResult = Windows.Forms.DialogResult.None
     End Sub
 
     Private Sub FinishButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FinishButton.Click
