@@ -29,6 +29,8 @@ Public Class TaskWizardForm2
     Private Sub TaskCancelButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles TaskCancelButton.Click
         If Navigator.CanCancel Then
             MyBase.DialogResult = DialogResult.Cancel
+        Else
+            MyBase.DialogResult = DialogResult.None
         End If
     End Sub
 
