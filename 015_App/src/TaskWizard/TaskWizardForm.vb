@@ -30,6 +30,8 @@ Public Class TaskWizardForm
     Private Sub TaskCancelButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TaskCancelButton.Click
         If Navigator.CanCancel() Then
             DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Else
+            DialogResult = System.Windows.Forms.DialogResult.None
         End If
     End Sub
 
