@@ -82,6 +82,57 @@ Public Class MigratorItemsPageTests
         Assert.Equal(True, applyAllStored)
     End Sub
 
+    ' Two library rows accepted (as the item selection dialog's OK accepts them); the second is removed on the items
+    ' page, which leaves it in the table marked Deleted. The first row's metadata choice with apply-all is then stored.
+    <Fact>
+    Public Sub MetadataApplyAllIsStoredAfterARowWasRemoved()
+        Const source As String = "http://127.0.0.1/sites/source/Contracts"
+        Const target As String = "http://127.0.0.1/sites/target/Archive"
+        Const removedSource As String = "http://127.0.0.1/sites/source/Invoices"
+        Dim applyAllStored As Object = Nothing
+        Dim failure As Exception = Nothing
+
+        Dim dialogTimer As New Timer With {.Interval = 200}
+        AddHandler dialogTimer.Tick, Sub()
+                                         Dim dialog As MetadataColumnsDialog = Application.OpenForms.OfType(Of MetadataColumnsDialog)().FirstOrDefault()
+                                         If dialog Is Nothing Then Return
+                                         dialogTimer.Stop()
+                                         CType(dialog.Controls.Find("chkApplyAll", True)(0), CheckBox).Checked = True
+                                         CType(dialog.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                     End Sub
+        Dim wizardTimer As New Timer With {.Interval = 200}
+        AddHandler wizardTimer.Tick, Sub()
+                                         wizardTimer.Stop()
+                                         Dim wizard As Wizards.LibraryTaskWizard = Application.OpenForms.OfType(Of Wizards.LibraryTaskWizard)().Single()
+                                         Try
+                                             Dim context As ITaskContext = CType(wizard.Navigator, Wizards.Navigators.DefaultTaskNavigator)
+                                             Dim items As Pelvera.XPlica.Exporting.Model.ExportItemsDataFile = context.TaskSettings.ExportItems
+                                             items.Add(source, target, "Contracts", source, "File", """""", SPTreeNodeType.DocumentLibrary, False, False, False, "SelectedItems", 1, "", False, "", "", "", "", False, False, "", "", "")
+                                             items.Add(removedSource, target, "Invoices", removedSource, "File", """""", SPTreeNodeType.DocumentLibrary, False, False, False, "SelectedItems", 1, "", False, "", "", "", "", False, False, "", "", "")
+                                             items.ContentTable.AcceptChanges()
+                                             context.ActivateView("ItemsExportViewName")
+                                             Dim list As ListView = Find(Of ListView)(Find(Of RibbonLibrary.ExtListView)(wizard))
+                                             list.Items(1).Selected = True
+                                             list.ContextMenuStrip.Items.Cast(Of ToolStripItem)().Single(Function(menuItem) menuItem.Text = "Remove").PerformClick()
+                                             list.Items(0).Selected = True
+                                             dialogTimer.Start()
+                                             list.ContextMenuStrip.Items.Cast(Of ToolStripItem)().Single(Function(menuItem) menuItem.Text = "Metadata file").PerformClick()
+                                             applyAllStored = items.Find(source, target)(Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.IsVersionFetchDateNotUpdate)
+                                         Catch ex As Exception
+                                             failure = ex
+                                         Finally
+                                             wizard.DialogResult = DialogResult.Abort
+                                         End Try
+                                     End Sub
+        wizardTimer.Start()
+        ListUpdater.Startup.Run({"migrate", "ItemsJob2", "Default"})
+        wizardTimer.Dispose()
+        dialogTimer.Dispose()
+
+        Assert.Null(failure)
+        Assert.Equal(True, applyAllStored)
+    End Sub
+
     ' The filter dialog's list rule, in basic mode, on a row whose list rules the advanced filters saved: the list filter
     ' dialog offers one empty row, and OK closes it.
     <Fact>
