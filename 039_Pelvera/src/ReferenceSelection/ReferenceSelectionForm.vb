@@ -219,6 +219,7 @@ Partial Public Class ReferenceSelectionForm
                     Me._remoteListResult = DirectCast(response, RemoteListResultWithFields)
                     Me.listData = Me._remoteListResult.GetListData()
                 Case Else
+                    Me.listData = Nothing
                     MessageBox.Show(Me.listTask.GetOwnerWindow(), AppConstants.msg_SiteConnection, AppHost.GetInstance().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Select
 
