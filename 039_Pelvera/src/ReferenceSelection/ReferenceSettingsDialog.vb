@@ -489,7 +489,7 @@ Partial Public Class ReferenceSettingsDialog
                     Next
                     ' The list is sorted and uses MultiSimple selection, so this preselects the
                     ' alphabetically first field.
-                    Me.AvailableFieldsListBox.SelectedIndex = 0
+                    If Me.AvailableFieldsListBox.Items.Count > 0 Then Me.AvailableFieldsListBox.SelectedIndex = 0
                 End If
             End If
         Catch ex As RemoteException
