@@ -99,6 +99,8 @@ Partial Public Class ReferenceSettingsDialog
         Catch ex As System.Exception
             MessageBox.Show(ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.dji(), ex.Message)
+        Finally
+            If form IsNot Nothing Then form.Dispose()
         End Try
 
     End Sub
@@ -259,6 +261,8 @@ Partial Public Class ReferenceSettingsDialog
             End If
         Catch ex As System.Exception
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.djg(), ex.Message)
+        Finally
+            If selectionForm IsNot Nothing Then selectionForm.Dispose()
         End Try
 
     End Sub
