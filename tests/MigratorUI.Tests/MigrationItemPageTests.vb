@@ -51,4 +51,51 @@ Public Class MigrationItemPageTests
         Assert.Equal(MigrateAttachmentOptions.DoNotMigrate, settings.AttachmentSettings.AttachmentOption)
     End Sub
 
+    ' The reference selection form, as the settings dialog's grid button opens it (ReferenceSettingsDialog.EditReferenceColumn:
+    ' the task's settings and the row's list address); no chain reaches it (README), so it is opened as that call does.
+    <Fact>
+    Public Sub SetReferenceJoinsTheSelectedFieldsWithoutATrailingSeparator()
+        Dim settings As New TaskSettings()
+        settings.ItemOptions.SpecificReferenceOption = SpecificReferenceOptionLevel.ListUrlOption
+
+        Using form As New ReferenceSelection.ReferenceSelectionForm(settings, "http://src/sites/a/Lists/Contracts")
+            form.AvailableFieldsListBox.Items.AddRange(New Object() {"Author", "Title", "Modified"})
+            form.Show()
+            Application.DoEvents()
+            form.AvailableFieldsListBox.SetSelected(0, True)
+            form.AvailableFieldsListBox.SetSelected(2, True)
+            form.SetReferenceButton.PerformClick()
+
+            Assert.Equal("Author;Title", form.ReferenceUrls)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GoKeepsTheTypedListUrlAndTheListOption()
+        Dim settings As New TaskSettings()
+        ' The level the grid button sets for a person column before it opens the form.
+        settings.ItemOptions.SpecificReferenceOption = SpecificReferenceOptionLevel.Single
+        ' The load's connection is refused here (request parity); its message is answered by this timer.
+        Dim messageTimer As New Timer With {.Interval = 100}
+        AddHandler messageTimer.Tick, Sub()
+                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                              open.Close()
+                                          Next
+                                      End Sub
+
+        Using form As New ReferenceSelection.ReferenceSelectionForm(settings, "http://src/sites/a/Lists/Contracts")
+            form.Show()
+            Application.DoEvents()
+            form.ListUrlRadioButton.Checked = True
+            form.ListUrlTextBox.Text = "http://src/sites/a/Lists/Invoices"
+            messageTimer.Start()
+            form.GoButton.PerformClick()
+            messageTimer.Dispose()
+
+            Assert.True(form.ListUrlRadioButton.Checked)
+            Assert.True(form.ListUrlPanel.Visible)
+            Assert.Equal("http://src/sites/a/Lists/Invoices", form.ListUrlTextBox.Text)
+        End Using
+    End Sub
+
 End Class
