@@ -37,6 +37,8 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
             ' The close itself is confirmed once more in FormClosing.
             If (Me.Navigator.CanCancel()) Then
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+            Else
+                Me.DialogResult = System.Windows.Forms.DialogResult.None
             End If
         End Sub
 
