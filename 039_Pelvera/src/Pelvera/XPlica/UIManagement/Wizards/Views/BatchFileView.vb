@@ -169,6 +169,8 @@ Public Class BatchFileView
             'Enable or disable the View Metadata button
             If GetError(txtFileName) = "" Then
                 ExtractBatchFile()
+            Else
+                cmdViewExtractedMetadata.Enabled = False
             End If
 
         Catch ex As System.Exception
