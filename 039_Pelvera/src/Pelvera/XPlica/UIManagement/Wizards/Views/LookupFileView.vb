@@ -249,13 +249,13 @@ Public Class LookupFileView
             LoadBatchPanel()
             If _taskSettings.Lookup.MetadataSheet <> "" Then
                 If (cboSheetName.Items.Count > 0) Then
-                    ' FindStringExact matches the whole name and returns -1 when nothing matches,
-                    ' which falls to the Else branch and selects the first item.
-                    If (cboSheetName.FindStringExact(_taskSettings.Lookup.MetadataSheet) >= 0) Then
-                        cboSheetName.Text = _taskSettings.Lookup.MetadataSheet
-                    Else
-                        cboSheetName.SelectedIndex = 0
+                    ' FindStringExact matches the whole name and returns -1 when nothing matches.
+                    ' A name missing from the list, as a sheet typed through the hidden-sheet
+                    ' button, is added to it, as that button does.
+                    If (cboSheetName.FindStringExact(_taskSettings.Lookup.MetadataSheet) < 0) Then
+                        cboSheetName.Items.Add(_taskSettings.Lookup.MetadataSheet)
                     End If
+                    cboSheetName.Text = _taskSettings.Lookup.MetadataSheet
                 End If
             End If
             ' Index 0 of each format list stands for "no format": an empty saved value selects it,
