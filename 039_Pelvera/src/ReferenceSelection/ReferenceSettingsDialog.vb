@@ -99,6 +99,8 @@ Partial Public Class ReferenceSettingsDialog
         Catch ex As System.Exception
             MessageBox.Show(ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.dji(), ex.Message)
+        Finally
+            If form IsNot Nothing Then form.Dispose()
         End Try
 
     End Sub
@@ -259,6 +261,8 @@ Partial Public Class ReferenceSettingsDialog
             End If
         Catch ex As System.Exception
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.djg(), ex.Message)
+        Finally
+            If selectionForm IsNot Nothing Then selectionForm.Dispose()
         End Try
 
     End Sub
@@ -471,6 +475,7 @@ Partial Public Class ReferenceSettingsDialog
                     Me.SWwCbZ = CType(response, RemoteListResultWithFields)
                     Me.currentList = Me.SWwCbZ.GetList()
                 Case Else
+                    Me.currentList = Nothing
                     MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
                                     AppHost.GetErrorLogWriter().ProductName, _
                                     MessageBoxButtons.OK, _
@@ -488,7 +493,7 @@ Partial Public Class ReferenceSettingsDialog
                     Next
                     ' The list is sorted and uses MultiSimple selection, so this preselects the
                     ' alphabetically first field.
-                    Me.AvailableFieldsListBox.SelectedIndex = 0
+                    If Me.AvailableFieldsListBox.Items.Count > 0 Then Me.AvailableFieldsListBox.SelectedIndex = 0
                 End If
             End If
         Catch ex As RemoteException

@@ -148,7 +148,7 @@ Namespace Pelvera.XPlica.UIManagement
 
             Me._errorActivityViewFilterToolStripCombo = DirectCast(Me._errorActivityView, IFilterableActivityPageView).ViewFilterControl
             AddHandler Me._errorActivityViewFilterToolStripCombo.SelectedIndexChanged, AddressOf Me.ErrorViewFilter_SelectedIndexChanged
-            Me._errorActivityFilterToolStripCombo.SelectedIndex = 0
+            Me._errorActivityViewFilterToolStripCombo.SelectedIndex = 0
 
             'DetailedActivitylog
             Me._detailedErrorActivityFilterToolStripButton = DirectCast(Me._detailedActivityView, IFilterableActivityPageView).ErrorControl
@@ -220,6 +220,7 @@ Namespace Pelvera.XPlica.UIManagement
                     viewGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                     GridView.ResizeGridView(viewGrid)
                     viewGrid.BackgroundColor = Color.FromKnownColor(KnownColor.Window)
+                    GridView.LockWindowUpdate(System.IntPtr.Zero)
                 Case ComponentBaseName.TaskMigrationSettingsViewName
                     viewGrid = Me._migrationSettingsActivityView.ContentView
 
@@ -396,6 +397,8 @@ Namespace Pelvera.XPlica.UIManagement
         ''' The base serialization runs first; SaveResult then builds the workbook from fileName.
         ''' </summary>
         Public Overrides Sub Serialize(ByVal pageViewName As String, ByVal fileName As String)
+            ' A cancel requested during an earlier load or save does not stop this one.
+            Me._cancelLoad = False
             MyBase.Serialize(pageViewName, fileName)
             SaveResult(fileName)
         End Sub
