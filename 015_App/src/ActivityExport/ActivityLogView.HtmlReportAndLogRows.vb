@@ -19,7 +19,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 ' has no Catch, so the exception leaves the event.
                 StartExport(CType(e.nDYHUZ(), __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f))
             Case StringResources.cqf()
-                processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+                processStatusUpdater1.SetMarqueeStyle(True)
                 processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cqd(), 100)
         End Select
     End Sub
@@ -475,7 +475,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnBeginPage()
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(False)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(False)
         End Sub
 
         Public Sub OnEnd()
@@ -484,7 +484,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
 
         Public Sub OnEndPage()
             Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cmm(), 100)
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' Update accepts the rows it writes, so a row is not inserted again at a later page
             ' end.
             Me.dataAdapterProcessor.Update(Me.dataSetProcessor, StringResources.cny())
@@ -614,7 +614,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnBeginPage()
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(False)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(False)
         End Sub
 
         Public Sub OnEnd()
@@ -623,7 +623,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
 
         Public Sub OnEndPage()
             Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cme(), 100)
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' The table must hold only added rows, because Update has only an insert command to
             ' run.
             Me.dataAdapter.Update(Me.dtstProcessor, StringResources.clw())
@@ -757,7 +757,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 Me.NumberOfRowsPerPage = 0
             End If
 
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
 
             ' The sequence number is read before it is incremented, so the first page uses the
             ' bare name from cnm and later pages append 1, 2 and so on.
@@ -794,7 +794,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Me.dataAdapter.InsertCommand.Parameters.Add(StringResources.cns(), OleDbType.VarChar, 1024).SourceColumn = StringResources.cnt()
             Me.dataAdapter.InsertCommand.Parameters.Add(StringResources.cna(), OleDbType.Date).SourceColumn = StringResources.cnb()
 
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(False)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(False)
         End Sub
 
         Public Sub OnEnd()
@@ -803,7 +803,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
 
         Public Sub OnEndPage()
             Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cmm(), 100)
-            Me.solution.processStatusUpdater1.__n31a2719482419b0b956ec4ca(True)
+            Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' Update runs only InsertCommand, so the table must hold only added rows; a modified
             ' or deleted row makes Update throw because no update or delete command is set. Update
             ' accepts the rows it writes. The connection is then closed, so the next OnBeginPage

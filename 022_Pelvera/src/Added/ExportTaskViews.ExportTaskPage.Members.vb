@@ -108,7 +108,7 @@ Namespace ExportTaskViews
         End Sub
 
         <Extension()>
-        Public Sub __n31a2719482419b0b956ec4ca(ByVal updater As ProcessStatusUpdater, ByVal running As Boolean)
+        Public Sub SetMarqueeStyle(ByVal updater As ProcessStatusUpdater, ByVal running As Boolean)
             updater.MarqueeStyle = running
         End Sub
 

@@ -2075,7 +2075,7 @@ Partial Public Class ExportTaskPage
         End Sub
 
         Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
@@ -2083,7 +2083,7 @@ Partial Public Class ExportTaskPage
 
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
             owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjw())
         End Sub
 
@@ -2201,7 +2201,7 @@ Partial Public Class ExportTaskPage
         End Sub
 
         Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
@@ -2209,7 +2209,7 @@ Partial Public Class ExportTaskPage
 
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
             owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cjs(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjn())
         End Sub
 
@@ -2325,7 +2325,7 @@ Partial Public Class ExportTaskPage
                 batchSize = CInt(remaining)
                 remaining = 0
             End If
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
             sheetName = CreateSheet(connectionString, sheetIndex)
             sheetIndex += 1
             connection = New OleDb.OleDbConnection(connectionString)
@@ -2341,7 +2341,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjd()
             adapter.InsertCommand.Parameters.Add(MessageText.cje(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjf()
             adapter.InsertCommand.Parameters.Add(MessageText.cjg(), OleDb.OleDbType.Date).SourceColumn = MessageText.cjh()
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
@@ -2354,7 +2354,7 @@ Partial Public Class ExportTaskPage
         ''' </summary>
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
             owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjl())
             If connection IsNot Nothing Then
                 If connection.State <> ConnectionState.Closed Then connection.Close()
@@ -2505,7 +2505,7 @@ Partial Public Class ExportTaskPage
                 batchSize = CInt(remaining)
                 remaining = 0
             End If
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
             sheetName = CreateSheet(connectionString, sheetIndex)
             sheetIndex += 1
             connection = New OleDb.OleDbConnection(connectionString)
@@ -2521,7 +2521,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjd()
             adapter.InsertCommand.Parameters.Add(MessageText.cje(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjf()
             adapter.InsertCommand.Parameters.Add(MessageText.cjg(), OleDb.OleDbType.Date).SourceColumn = MessageText.cjh()
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(False)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
@@ -2529,7 +2529,7 @@ Partial Public Class ExportTaskPage
 
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
             owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.__n31a2719482419b0b956ec4ca(True)
+            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cis())
             If connection IsNot Nothing Then
                 If connection.State <> ConnectionState.Closed Then connection.Close()

@@ -363,7 +363,7 @@ Public Class DestinationSitePage
             taskName = e.jpY74()
             If taskName = MessageText.bwg Then
                 ' Both tasks set this True on entry, and the Finally always resets it to False.
-                taskRunner.__n31a2719482419b0b956ec4ca(True)
+                taskRunner.SetMarqueeStyle(True)
                 connectError = String.Empty
                 appError = String.Empty
                 Me.taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwh)
@@ -403,7 +403,7 @@ Public Class DestinationSitePage
                     DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZCLLP2 = Me.siteSupported
                 End If
             ElseIf taskName = MessageText.bvn Then
-                taskRunner.__n31a2719482419b0b956ec4ca(True)
+                taskRunner.SetMarqueeStyle(True)
                 Me.taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwh)
                 RefreshTargetObject()
 
@@ -427,7 +427,7 @@ Public Class DestinationSitePage
         Catch extmem As Exception
             connectError = extmem.Message
         Finally
-            taskRunner.__n31a2719482419b0b956ec4ca(False)
+            taskRunner.SetMarqueeStyle(False)
         End Try
 
     End Sub

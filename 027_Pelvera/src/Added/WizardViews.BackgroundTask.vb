@@ -65,7 +65,7 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>A running bar (True) while a step of unknown length goes on; False before a counted loop.</summary>
-        Public Sub __n31a2719482419b0b956ec4ca(ByVal running As Boolean)
+        Public Sub SetMarqueeStyle(ByVal running As Boolean)
             MarqueeStyle = running
         End Sub
 

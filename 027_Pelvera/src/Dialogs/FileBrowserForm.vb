@@ -1317,7 +1317,7 @@ Public Class FileBrowserForm
         Dim index As Integer = 0
 
         Try
-            taskRunner.__n31a2719482419b0b956ec4ca(True)
+            taskRunner.SetMarqueeStyle(True)
             table = dataService.__n3ade963cfeb01a2079936e1c.__n56cc21f2fc2ccf96ed248524()
             rows = table.Rows
             rowCount = rows.Count
@@ -1349,7 +1349,7 @@ Public Class FileBrowserForm
                 Strings2.cyk, Strings2.czk, ex.Message)
         Finally
             ApplicationHost.GridPaintSuspender.LockWindowPainting(IntPtr.Zero)
-            taskRunner.__n31a2719482419b0b956ec4ca(False)
+            taskRunner.SetMarqueeStyle(False)
             table = Nothing
 
         End Try

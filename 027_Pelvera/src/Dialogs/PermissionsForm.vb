@@ -277,7 +277,7 @@ Public Class PermissionsForm
                     LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dbc(), ex.Message)
                 End Try
             Case Strings2.dng()
-                _TaskListAssignObj.__n31a2719482419b0b956ec4ca(True)
+                _TaskListAssignObj.SetMarqueeStyle(True)
                 _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.crq())
                 Dim SiteURL = e.nDYHUZ()(0).ToString()
                 Dim ListName = e.nDYHUZ()(1).ToString()
@@ -331,7 +331,7 @@ Public Class PermissionsForm
                     LogManager.GetErrorLogWriter().WriteToLog(Strings2.dnh(), Strings2.dni(), ex.Message)
                 End Try
             Case Strings2.dnj()
-                _TaskListAssignObj.__n31a2719482419b0b956ec4ca(True)
+                _TaskListAssignObj.SetMarqueeStyle(True)
                 _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.crq())
                 Dim SiteURL = e.nDYHUZ()(0).ToString()
                 Dim LibName = e.nDYHUZ()(1).ToString()
@@ -366,7 +366,7 @@ Public Class PermissionsForm
     End Sub
     Private Sub LoadSitePermissions(ByVal sourceContext As SiteContext, Optional ByVal SiteUrl As String = "", Optional ByVal _credential As System.Net.ICredentials = Nothing)
         Try
-            _TaskListAssignObj.__n31a2719482419b0b956ec4ca(False)
+            _TaskListAssignObj.SetMarqueeStyle(False)
 
             Dim Tasklistassign As String = String.Empty
             Dim TListDictionary = _AclReader.__na9f1ad0e20beaf42fa4d0e87(sourceContext, Tasklistassign)
@@ -411,7 +411,7 @@ Public Class PermissionsForm
 
     Private Sub LoadExtraPrincipals(ByVal sourceContext As SiteContext, Optional ByVal SiteUrl As String = "", Optional ByVal _credential As System.Net.ICredentials = Nothing)
         Try
-            _TaskListAssignObj.__n31a2719482419b0b956ec4ca(False)
+            _TaskListAssignObj.SetMarqueeStyle(False)
             Dim Tasklistassign As String = String.Empty
             Dim TListDictionary = _AclReader.__n59a020b73c32bad37074e848(sourceContext, Tasklistassign)
 

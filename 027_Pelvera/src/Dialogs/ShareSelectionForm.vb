@@ -167,9 +167,9 @@ Public Class ShareSelectionForm
                 Finally
                 End Try
             Case Strings2.dpe
-                Me.ScanTask.__n31a2719482419b0b956ec4ca(True)
+                Me.ScanTask.SetMarqueeStyle(True)
                 selectedPaths = Me.GetCheckedPaths(SourceTreeView.Nodes)
-                Me.ScanTask.__n31a2719482419b0b956ec4ca(False)
+                Me.ScanTask.SetMarqueeStyle(False)
         End Select
     End Sub
     ''' <summary>

@@ -36,13 +36,13 @@ Partial Public Class MappingSettingsForm
                     CompleteReport()
                 End If
             Case Strings2.hza()
-                processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+                processStatusUpdater.SetMarqueeStyle(True)
                 LoadColumnLists()
                 processStatusUpdater.__na8681e1addc28b345904a4d2(Strings2.fye(), 100)
             Case Strings2.hzb()
                 ' The busy indicator is switched on here. The Finally below switches it off on
                 ' every exit path, including after a logged exception.
-                processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+                processStatusUpdater.SetMarqueeStyle(True)
                 Try
                     Using rootEntry As New DirectoryEntry()
                     rootEntry.Path = Strings2.hzc()
@@ -65,10 +65,10 @@ Partial Public Class MappingSettingsForm
                 Catch ex As Exception
                     LogManager.GetLogger().WriteToLog(Strings2.fcs(), Strings2.hze(), ex.Message)
                 Finally
-                    processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
+                    processStatusUpdater.SetMarqueeStyle(False)
                 End Try
             Case Strings2.hzf()
-                processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+                processStatusUpdater.SetMarqueeStyle(True)
                 Try
                     Dim filter As NodeFilter = Nothing
                     ' Only StsProvider.None builds the filter without an owner form. Every other
@@ -98,7 +98,7 @@ Partial Public Class MappingSettingsForm
                     Me.Invoke(New Func(Of DialogResult)(Function() errorDialog.ShowError))
                     LogManager.GetLogger().WriteToLog(Strings2.fcs(), Strings2.hzg(), errorDialog.ErrorInfo.Message)
                 Finally
-                    processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
+                    processStatusUpdater.SetMarqueeStyle(False)
                 End Try
             Case Strings2.hzh()
                 ' Default user mappings are created and saved only when the file is absent. An

@@ -12,7 +12,7 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>A running bar while the row count is unknown (MetadataForm: MarqueeStyle).</summary>
-        Public Sub __n31a2719482419b0b956ec4ca(ByVal marquee As Boolean)
+        Public Sub SetMarqueeStyle(ByVal marquee As Boolean)
             ProgressMarquee = marquee
         End Sub
 

@@ -199,7 +199,7 @@ Partial Public Class MetadataBrowserForm
         ' table, not the page size.
         Dim rowNo As Double = ROWSPERPAGE
         Try
-            processStatusUpdater.__n31a2719482419b0b956ec4ca(True)
+            processStatusUpdater.SetMarqueeStyle(True)
 
             'Disable datagrid
             AppHost.GridHelper.Sz1ySZ(MetadataDataGridView)
@@ -306,7 +306,7 @@ Partial Public Class MetadataBrowserForm
             MetadataDataGridView.Refresh()
             AppHost.GridHelper.LockWindowPainting(MetadataDataGridView.Handle)
 
-            processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
+            processStatusUpdater.SetMarqueeStyle(False)
 
             processStatusUpdater.__n225c919d3a5af953c53f6bef().Refresh()
 

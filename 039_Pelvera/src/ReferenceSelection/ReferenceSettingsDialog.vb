@@ -54,7 +54,7 @@ Partial Public Class ReferenceSettingsDialog
             Me.LoadListFields(Me.UrlTextBox.Text.Trim())
         ElseIf selectedCommandName = ResourceStrings.dja() Then
             Me.Notifier.__na8681e1addc28b345904a4d2(ResourceStrings.bls())
-            Me.Notifier.__n31a2719482419b0b956ec4ca(True)
+            Me.Notifier.SetMarqueeStyle(True)
             Me.isValidMetadata = Me.settings.Lookup.IsValidMetadataTable(Me.settings.BatchOptions.BatchFileName, Me.settings.BatchOptions.BatchSheetName, Me.metadataStatus)
         End If
 

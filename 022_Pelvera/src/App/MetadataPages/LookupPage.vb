@@ -558,7 +558,7 @@ Partial Public Class LookupPage
             lastError = String.Empty
             Try
                 taskRunner.__na8681e1addc28b345904a4d2(MessageText.bli())
-                taskRunner.__n31a2719482419b0b956ec4ca(True)
+                taskRunner.SetMarqueeStyle(True)
                 lookupSucceeded = taskSettings.Lookup.__n2f38affb71f54931d61dea9e(FilePathBox.Text.ToLower(), SheetBox.Text.ToString(), rowCount)
             Catch ex As Exception
                 lookupSucceeded = False
@@ -566,7 +566,7 @@ Partial Public Class LookupPage
                 lastError = ex.Message
             Finally
                 ' Runs on success and failure alike to undo the True call above.
-                taskRunner.__n31a2719482419b0b956ec4ca(False)
+                taskRunner.SetMarqueeStyle(False)
             End Try
         End If
     End Sub

@@ -332,7 +332,7 @@ Public Class TemplateSelectionPage
                     _taskRunner.__na8681e1addc28b345904a4d2(UiStrings.bhw())
                     ' This call is made with True here and with False in Finally, so the pair
                     ' stays balanced when listing fails.
-                    _taskRunner.__n31a2719482419b0b956ec4ca(True)
+                    _taskRunner.SetMarqueeStyle(True)
                     If Directory.Exists(AppPaths.GetApplicationFolder() & UiStrings.bhx()) Then
 
                         Dim arrlist As String() = Directory.GetDirectories(AppPaths.GetApplicationFolder() & UiStrings.bhx())
@@ -410,14 +410,14 @@ Public Class TemplateSelectionPage
                     Logging.LogHost.GetErrorLogWriter().WriteToLog(UiStrings.bia(), UiStrings.bic(), objError.Message)
 
                 Finally
-                    _taskRunner.__n31a2719482419b0b956ec4ca(False)
+                    _taskRunner.SetMarqueeStyle(False)
                 End Try
 
             Case UiStrings.bid()
 
                 Try
                     _taskRunner.__na8681e1addc28b345904a4d2(UiStrings.bhw())
-                    _taskRunner.__n31a2719482419b0b956ec4ca(True)
+                    _taskRunner.SetMarqueeStyle(True)
 
                     ' Each list starts with the UiStrings.bie() placeholder, so index 0 means no
                     ' template. Load maps an empty saved name to index 0, and Save maps index 0
@@ -484,7 +484,7 @@ Public Class TemplateSelectionPage
                     DomainTemplateComboBox.SelectedIndex = 0
                     UserTemplateComboBox.SelectedIndex = 0
                     MetadataComboBox.SelectedIndex = 0
-                    _taskRunner.__n31a2719482419b0b956ec4ca(False)
+                    _taskRunner.SetMarqueeStyle(False)
                 End Try
         End Select
 

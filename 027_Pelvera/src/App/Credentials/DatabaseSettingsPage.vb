@@ -187,7 +187,7 @@ Partial Friend Class DatabaseSettingsPage
     ''' </summary>
     Private Sub ConnectionTask_Run(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles connectionTask.BackgroundTaskCompleted
 
-        connectionTask.__n31a2719482419b0b956ec4ca(True)
+        connectionTask.SetMarqueeStyle(True)
 
 
         Try
@@ -236,7 +236,7 @@ Partial Friend Class DatabaseSettingsPage
         Finally
 
             ' Always paired with the True call at the start, even on failure.
-            connectionTask.__n31a2719482419b0b956ec4ca(False)
+            connectionTask.SetMarqueeStyle(False)
         End Try
 
     End Sub

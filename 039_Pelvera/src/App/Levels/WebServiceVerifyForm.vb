@@ -46,7 +46,7 @@ Partial Public Class WebServiceVerifyForm
     Private Sub BeginWebServiceGetStateRequest(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles mVerificationTask.DoWork
         Try
             Try
-                mVerificationTask.__n31a2719482419b0b956ec4ca(True)
+                mVerificationTask.SetMarqueeStyle(True)
                 mVerificationTask.__na8681e1addc28b345904a4d2(ResourceStrings.bfr())
                 ev = New SiteClient(mCredential, ContextFactory.zy())
                 ey = ev.__nf0aee4889e3db025d72c081c(mWebServiceUrl, "")
@@ -73,7 +73,7 @@ Partial Public Class WebServiceVerifyForm
             End Try
         Finally
             ' Resets the task flag even when an exception escapes both catches.
-            mVerificationTask.__n31a2719482419b0b956ec4ca(False)
+            mVerificationTask.SetMarqueeStyle(False)
         End Try
     End Sub
 
