@@ -50,7 +50,7 @@ Namespace ExportTaskViews
         End Property
 
         ''' <summary>The host's progress window.</summary>
-        Private ReadOnly Property __nc85635f5759c4e625c611b73 As ProcessStatusUpdater
+        Private ReadOnly Property ProgressWindow As ProcessStatusUpdater
             Get
                 Return processStatusUpdater
             End Get

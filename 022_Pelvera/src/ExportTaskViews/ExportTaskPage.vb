@@ -365,12 +365,12 @@ Partial Public Class ExportTaskPage
     Private Sub LoadReport()
 
         ' Progress is reported at 0 and 100 around the report load, with no steps in between.
-        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cqn(), 0)
+        ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cqn(), 0)
 
         Dim report As New TaskReportPage(TaskName, TaskType, CType(CType(reportSection, IActivityPageView).ContentView, WebBrowser), ActivityLogPath & MessageText.cku())
         report.Load()
 
-        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cqn(), 100)
+        ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cqn(), 100)
 
     End Sub
 
@@ -626,7 +626,7 @@ Partial Public Class ExportTaskPage
                             libraryIndex += 1
                             ' Progress is the share of libraries done, so the 3rd of 4 reports 75.
                             ' libraryCount is at least 1 inside this loop.
-                            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
                         Else
 
                             If libraryRows.Length > 0 Then
@@ -645,7 +645,7 @@ Partial Public Class ExportTaskPage
                                 writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
                             End If
                             libraryIndex += 1
-                            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
                         End If
                     Next
                 End If
@@ -657,7 +657,7 @@ Partial Public Class ExportTaskPage
             ' CommitBatch hands over the collected rows; for the table writers this is the adapter
             ' update into the sheet.
             writer.__nac672c9be6d279a621678234()
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
@@ -852,7 +852,7 @@ Partial Public Class ExportTaskPage
             End If
 
             writer.__nac672c9be6d279a621678234()
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
         Finally
@@ -981,7 +981,7 @@ Partial Public Class ExportTaskPage
             ' For a GridRowWriter this value also becomes the size of its single pass.
             writer.ebd = totalCount
             writer.__n18006a0de48f6706eee95a87()
-            __nc85635f5759c4e625c611b73.__nf0af8cc65dc0498c2851cd99(True)
+            ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
                 Dim severity As Int32 = 0
@@ -1003,22 +1003,22 @@ Partial Public Class ExportTaskPage
                                 processed += 1
                                 ' The "/" operator divides as Double, so 2 of 3 rows gives 66.67,
                                 ' which CInt turns into 67.
-                                __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
                                 ' This exits only the inner loop. The Finally still commits the
                                 ' partial batch, and the check after the Try then ends the outer
                                 ' loop.
-                                If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                                If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                             End While
                         Catch ex As Exception
                             ' A failing batch stops every later batch. The Finally below still
                             ' commits the rows added before the failure.
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cok(), ex.Message})
-                            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.__nac672c9be6d279a621678234()
                         End Try
-                        If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                        If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
 
                 Else
@@ -1038,8 +1038,8 @@ Partial Public Class ExportTaskPage
                         ' sheet column order instead.
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, (severity = -5))
                         processed += 1
-                        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                        If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                        If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
                 End If
 
@@ -1047,7 +1047,7 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {String.Empty, MessageText.com()}, False)
             End If
 
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
             writer.__n901ca62d59c7baf772328630()
 
         Catch ex As Exception
@@ -1143,7 +1143,7 @@ Partial Public Class ExportTaskPage
 
             writer.ebd = totalCount
             writer.__n18006a0de48f6706eee95a87()
-            __nc85635f5759c4e625c611b73.__nf0af8cc65dc0498c2851cd99(True)
+            ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
 
@@ -1161,13 +1161,13 @@ Partial Public Class ExportTaskPage
                                 Dim secondValue As Double = 0.0
                                 writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                                 processed += 1
-                                __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                                If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                                If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                             End While
                         Catch ex As Exception
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
-                            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.__nac672c9be6d279a621678234()
                         End Try
@@ -1179,8 +1179,8 @@ Partial Public Class ExportTaskPage
                         Dim secondValue As Double = 0.0
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                         processed += 1
-                        __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                        If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                        If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
                 End If
 
@@ -1190,7 +1190,7 @@ Partial Public Class ExportTaskPage
 
             ' Completion is reported under clk(), the caption the metadata GridRowWriter is
             ' created with.
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.clk(), 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.clk(), 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
@@ -1266,7 +1266,7 @@ Partial Public Class ExportTaskPage
 
             writer.ebd = totalCount
             writer.__n18006a0de48f6706eee95a87()
-            __nc85635f5759c4e625c611b73.__nf0af8cc65dc0498c2851cd99(True)
+            ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
                 While writer.ebd > 0 And isReady
@@ -1281,13 +1281,13 @@ Partial Public Class ExportTaskPage
                             ' sheet table.
                             writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                             processed += 1
-                            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
-                            If __nc85635f5759c4e625c611b73.__n63503696df3665f66c9c53e2() Then Exit While
+                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                            If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                         End While
                     Catch ex As Exception
                         isReady = False
                         LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
-                        MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         writer.__nac672c9be6d279a621678234()
                     End Try
@@ -1295,7 +1295,7 @@ Partial Public Class ExportTaskPage
             Else
                 writer.AppendRow(New Object() {MessageText.cni()}, False)
             End If
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cnj(), 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cnj(), 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
@@ -1452,7 +1452,7 @@ Partial Public Class ExportTaskPage
             End If
 
             writer.__nac672c9be6d279a621678234()
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
         Finally
@@ -1755,7 +1755,7 @@ Partial Public Class ExportTaskPage
         Dim command As OleDb.OleDbCommand = Nothing
         Dim connection As OleDb.OleDbConnection = Nothing
         Try
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.ckh(), 0)
+            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.ckh(), 0)
 
             ' A workbook already at fileName is deleted first, so no sheets from an earlier save
             ' end up in the new file.
@@ -1817,14 +1817,14 @@ Partial Public Class ExportTaskPage
             LoadLibrarySettings(settingsWriter)
             settingsWriter.Dispose()
 
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.ckh(), 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.ckh(), 100)
 
 
         Catch ex As Exception
             ' A failure skips every sheet after it; the error is logged and shown in a message
             ' box.
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckp(), New Object() {MessageText.ckq(), ex.Message})
-            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckr(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckr(), MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If Not (command Is Nothing) Then
                 command.Dispose()
@@ -1857,7 +1857,7 @@ Partial Public Class ExportTaskPage
 
         Try
 
-            __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cke(), 0)
+            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cke(), 0)
 
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
@@ -1877,7 +1877,7 @@ Partial Public Class ExportTaskPage
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckf(), New Object() {sqlCommand, ex.Message})
-            MessageBox.Show(CType(__nc85635f5759c4e625c611b73.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckg(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckg(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             succeeded = False
         Finally
             If Not (command Is Nothing) Then
@@ -2075,15 +2075,15 @@ Partial Public Class ExportTaskPage
         End Sub
 
         Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
         End Sub
 
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
+            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjw())
         End Sub
 
@@ -2201,15 +2201,15 @@ Partial Public Class ExportTaskPage
         End Sub
 
         Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
         End Sub
 
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cjs(), 100)
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
+            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cjs(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjn())
         End Sub
 
@@ -2325,7 +2325,7 @@ Partial Public Class ExportTaskPage
                 batchSize = CInt(remaining)
                 remaining = 0
             End If
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             sheetName = CreateSheet(connectionString, sheetIndex)
             sheetIndex += 1
             connection = New OleDb.OleDbConnection(connectionString)
@@ -2341,7 +2341,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjd()
             adapter.InsertCommand.Parameters.Add(MessageText.cje(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjf()
             adapter.InsertCommand.Parameters.Add(MessageText.cjg(), OleDb.OleDbType.Date).SourceColumn = MessageText.cjh()
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
@@ -2353,8 +2353,8 @@ Partial Public Class ExportTaskPage
         ''' it.
         ''' </summary>
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
+            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjl())
             If connection IsNot Nothing Then
                 If connection.State <> ConnectionState.Closed Then connection.Close()
@@ -2505,7 +2505,7 @@ Partial Public Class ExportTaskPage
                 batchSize = CInt(remaining)
                 remaining = 0
             End If
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             sheetName = CreateSheet(connectionString, sheetIndex)
             sheetIndex += 1
             connection = New OleDb.OleDbConnection(connectionString)
@@ -2521,15 +2521,15 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjd()
             adapter.InsertCommand.Parameters.Add(MessageText.cje(), OleDb.OleDbType.VarChar, 1024).SourceColumn = MessageText.cjf()
             adapter.InsertCommand.Parameters.Add(MessageText.cjg(), OleDb.OleDbType.Date).SourceColumn = MessageText.cjh()
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(False)
+            owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
         End Sub
 
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
-            owner.__nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
-            owner.__nc85635f5759c4e625c611b73.SetMarqueeStyle(True)
+            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
+            owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cis())
             If connection IsNot Nothing Then
                 If connection.State <> ConnectionState.Closed Then connection.Close()
