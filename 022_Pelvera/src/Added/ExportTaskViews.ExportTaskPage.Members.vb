@@ -69,7 +69,7 @@ Namespace ExportTaskViews
         Partial Private Class GridRowWriter
 
             ''' <summary>Locks the grid's painting, clears its rows and sizes its columns before the first row; EndLoad unlocks.</summary>
-            Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+            Public Sub Open() Implements ay.OnStart
                 AppHost.WindowRedrawLock.LockWindowPainting(grid.Handle)
                 owner.ClearGridRows(grid)
                 grid.Invoke(New Action(Of DataGridView)(AddressOf owner.FitColumns), New Object() {grid})
@@ -84,7 +84,7 @@ Namespace ExportTaskViews
     ''' progress text, ProcessedCount the rows still to read and TotalCount those of the current batch.
     ''' </summary>
     Friend Interface ay
-        Sub __n18006a0de48f6706eee95a87()
+        Sub OnStart()
         Sub __n4f173e83f6172e836223fe00()
         Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
         Sub __nac672c9be6d279a621678234()

@@ -412,7 +412,7 @@ Partial Public Class ExportTaskPage
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
 
             Try
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
@@ -678,7 +678,7 @@ Partial Public Class ExportTaskPage
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
 
             Try
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
@@ -980,7 +980,7 @@ Partial Public Class ExportTaskPage
             ' Must be set before the first BeginBatch, which takes its batch size from this count.
             ' For a GridRowWriter this value also becomes the size of its single pass.
             writer.ebd = totalCount
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
             ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
@@ -1142,7 +1142,7 @@ Partial Public Class ExportTaskPage
         Try
 
             writer.ebd = totalCount
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
             ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
@@ -1265,7 +1265,7 @@ Partial Public Class ExportTaskPage
         Try
 
             writer.ebd = totalCount
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
             ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
@@ -1322,7 +1322,7 @@ Partial Public Class ExportTaskPage
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
-            writer.__n18006a0de48f6706eee95a87()
+            writer.OnStart()
 
             Try
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
@@ -2091,7 +2091,7 @@ Partial Public Class ExportTaskPage
         ''' Fill reads the sheet's current columns into table. AddRow later fills those columns by
         ''' position, so the loader's value order has to follow the sheet's column order.
         ''' </summary>
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements ay.OnStart
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
             adapter = New OleDb.OleDbDataAdapter(MessageText.cjv(), connection)
@@ -2213,7 +2213,7 @@ Partial Public Class ExportTaskPage
             adapter.Update(data, MessageText.cjn())
         End Sub
 
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements ay.OnStart
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
             adapter = New OleDb.OleDbDataAdapter(MessageText.cit() & sheetName & MessageText.ciu(), connection)
@@ -2363,7 +2363,7 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements ay.OnStart
         End Sub
 
         Public ReadOnly Property Caption As String Implements ay.ebb
@@ -2538,7 +2538,7 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
+        Public Sub Open() Implements ay.OnStart
         End Sub
 
         Public ReadOnly Property TotalCount As Long Implements ay.ebc
