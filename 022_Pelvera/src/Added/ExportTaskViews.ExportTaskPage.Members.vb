@@ -85,7 +85,7 @@ Namespace ExportTaskViews
     ''' </summary>
     Friend Interface ay
         Sub OnStart()
-        Sub __n4f173e83f6172e836223fe00()
+        Sub OnBeginPage()
         Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
         Sub __nac672c9be6d279a621678234()
         Sub __n901ca62d59c7baf772328630()

@@ -992,7 +992,7 @@ Partial Public Class ExportTaskPage
 
                     While writer.ebd > 0 And isReady
                         Try
-                            writer.__n4f173e83f6172e836223fe00()
+                            writer.OnBeginPage()
                             processed = 0
                             batchSize = writer.ebc
                             While processed < batchSize AndAlso reader.Read()
@@ -1153,7 +1153,7 @@ Partial Public Class ExportTaskPage
 
                     While writer.ebd > 0 And isReady
                         Try
-                            writer.__n4f173e83f6172e836223fe00()
+                            writer.OnBeginPage()
                             processed = 0
                             batchSize = writer.ebc
                             While processed < batchSize AndAlso reader.Read()
@@ -1271,7 +1271,7 @@ Partial Public Class ExportTaskPage
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
                 While writer.ebd > 0 And isReady
                     Try
-                        writer.__n4f173e83f6172e836223fe00()
+                        writer.OnBeginPage()
                         processed = 0
                         batchSize = writer.ebc
                         While processed < batchSize AndAlso reader.Read()
@@ -2002,7 +2002,7 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements ay.OnBeginPage
         End Sub
 
         ''' <summary>
@@ -2074,7 +2074,7 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements ay.OnBeginPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
@@ -2200,7 +2200,7 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements ay.OnBeginPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
@@ -2314,7 +2314,7 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements ay.OnBeginPage
             ' Each batch takes at most 65535 rows from the remaining count and gets a sheet of its
             ' own. For 150000 rows the batches are 65535, 65535 and 18930, written to three sheets
             ' with indexes 0, 1 and 2.
@@ -2497,7 +2497,7 @@ Partial Public Class ExportTaskPage
         ''' Same per-sheet batching as PagedTableWriter; the connection opened here is closed in
         ''' CommitBatch.
         ''' </summary>
-        Public Sub BeginBatch() Implements ay.__n4f173e83f6172e836223fe00
+        Public Sub BeginBatch() Implements ay.OnBeginPage
             If remaining >= 65535 Then
                 batchSize = 65535
                 remaining = remaining - 65535
