@@ -87,7 +87,7 @@ Namespace ExportTaskViews
         Sub OnStart()
         Sub OnBeginPage()
         Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
-        Sub __nac672c9be6d279a621678234()
+        Sub OnEndPage()
         Sub __n901ca62d59c7baf772328630()
         ReadOnly Property ebb As String
         ReadOnly Property ebc As Long

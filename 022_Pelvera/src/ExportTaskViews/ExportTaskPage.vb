@@ -656,7 +656,7 @@ Partial Public Class ExportTaskPage
 
             ' CommitBatch hands over the collected rows; for the table writers this is the adapter
             ' update into the sheet.
-            writer.__nac672c9be6d279a621678234()
+            writer.OnEndPage()
             ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
 
         Catch ex As Exception
@@ -851,7 +851,7 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {MessageText.cmy()}, True)
             End If
 
-            writer.__nac672c9be6d279a621678234()
+            writer.OnEndPage()
             ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
@@ -1016,7 +1016,7 @@ Partial Public Class ExportTaskPage
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cok(), ex.Message})
                             MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
-                            writer.__nac672c9be6d279a621678234()
+                            writer.OnEndPage()
                         End Try
                         If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
@@ -1169,7 +1169,7 @@ Partial Public Class ExportTaskPage
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
                             MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
-                            writer.__nac672c9be6d279a621678234()
+                            writer.OnEndPage()
                         End Try
                     End While
 
@@ -1289,7 +1289,7 @@ Partial Public Class ExportTaskPage
                         LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
                         MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
-                        writer.__nac672c9be6d279a621678234()
+                        writer.OnEndPage()
                     End Try
                 End While
             Else
@@ -1451,7 +1451,7 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {MessageText.cmy()}, True)
             End If
 
-            writer.__nac672c9be6d279a621678234()
+            writer.OnEndPage()
             ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
@@ -2012,7 +2012,7 @@ Partial Public Class ExportTaskPage
             WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
+        Public Sub CommitBatch() Implements ay.OnEndPage
             ' Resetting to 0 is what ends the batch loop in LoadSourceLog and the paged loops
             ' after one pass. A grid never gets a second batch, so the first inner loop must read
             ' every row.
@@ -2081,7 +2081,7 @@ Partial Public Class ExportTaskPage
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
+        Public Sub CommitBatch() Implements ay.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjw())
@@ -2207,7 +2207,7 @@ Partial Public Class ExportTaskPage
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
+        Public Sub CommitBatch() Implements ay.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cjs(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjn())
@@ -2352,7 +2352,7 @@ Partial Public Class ExportTaskPage
         ''' connection. The next BeginBatch creates the next sheet and opens a fresh connection for
         ''' it.
         ''' </summary>
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
+        Public Sub CommitBatch() Implements ay.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjl())
@@ -2527,7 +2527,7 @@ Partial Public Class ExportTaskPage
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
         End Sub
 
-        Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234
+        Public Sub CommitBatch() Implements ay.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cis())
