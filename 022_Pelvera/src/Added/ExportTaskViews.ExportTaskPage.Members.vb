@@ -88,7 +88,7 @@ Namespace ExportTaskViews
         Sub OnBeginPage()
         Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
         Sub OnEndPage()
-        Sub __n901ca62d59c7baf772328630()
+        Sub OnEnd()
         ReadOnly Property ebb As String
         ReadOnly Property ebc As Long
         Property ebd As Long

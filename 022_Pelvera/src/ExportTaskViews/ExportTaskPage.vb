@@ -664,7 +664,7 @@ Partial Public Class ExportTaskPage
         Finally
             taskData = Nothing
             ' EndLoad runs even after a failure.
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
         End Try
 
     End Sub
@@ -857,7 +857,7 @@ Partial Public Class ExportTaskPage
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
         Finally
             taskData = Nothing
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
         End Try
     End Sub
 
@@ -1048,7 +1048,7 @@ Partial Public Class ExportTaskPage
             End If
 
             ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.con(), MessageText.cnh(), ex.Message})
@@ -1196,7 +1196,7 @@ Partial Public Class ExportTaskPage
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
         Finally
             ' EndLoad runs before the reader is closed, even when loading failed.
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
             If Not (reader Is Nothing) Then
                 If Not (reader.IsClosed) Then reader.Close()
                 reader = Nothing
@@ -1300,7 +1300,7 @@ Partial Public Class ExportTaskPage
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
         Finally
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
             If Not (reader Is Nothing) Then
                 If Not (reader.IsClosed) Then reader.Close()
                 reader = Nothing
@@ -1457,7 +1457,7 @@ Partial Public Class ExportTaskPage
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
         Finally
             taskData = Nothing
-            writer.__n901ca62d59c7baf772328630()
+            writer.OnEnd()
         End Try
     End Sub
 
@@ -2008,7 +2008,7 @@ Partial Public Class ExportTaskPage
         ''' <summary>
         ''' Calls LockWindowPainting with IntPtr.Zero, the same call that ends each rebuild in Initialize.
         ''' </summary>
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements ay.OnEnd
             WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
         End Sub
 
@@ -2078,7 +2078,7 @@ Partial Public Class ExportTaskPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements ay.OnEnd
         End Sub
 
         Public Sub CommitBatch() Implements ay.OnEndPage
@@ -2204,7 +2204,7 @@ Partial Public Class ExportTaskPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements ay.OnEnd
         End Sub
 
         Public Sub CommitBatch() Implements ay.OnEndPage
@@ -2344,7 +2344,7 @@ Partial Public Class ExportTaskPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements ay.OnEnd
         End Sub
 
         ''' <summary>
@@ -2524,7 +2524,7 @@ Partial Public Class ExportTaskPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
+        Public Sub EndLoad() Implements ay.OnEnd
         End Sub
 
         Public Sub CommitBatch() Implements ay.OnEndPage
