@@ -40,7 +40,7 @@ Namespace ExportTaskViews
         End Property
 
         ''' <summary>Set by CancelLoad; the loaders stop at their next row.</summary>
-        Private Property __n285fac1686870b5c02baa995 As Boolean
+        Private Property LoadCancelled As Boolean
             Get
                 Return _cancelLoad
             End Get

@@ -302,7 +302,7 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Public Overrides Sub Load(ByVal pageViewName As String)
 
-        __n285fac1686870b5c02baa995 = False
+        LoadCancelled = False
 
         Select Case pageViewName
             Case MessageText.cqo()
