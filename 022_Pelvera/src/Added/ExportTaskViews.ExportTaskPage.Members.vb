@@ -274,7 +274,7 @@ Namespace ListUpdaterEngine
             MyBase.New(taskName, taskType, credentials, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Claims, Nothing)
         End Sub
 
-        Public Function __nbc1a773b0e78cf16b97ba48a() As Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult
+        Public Function GetExportProcessResult() As Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult
             Return ListItemProcessCountSet
         End Function
 

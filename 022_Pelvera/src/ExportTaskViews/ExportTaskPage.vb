@@ -418,7 +418,7 @@ Partial Public Class ExportTaskPage
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
-                    taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
+                    taskData.GetExportProcessResult().ReadXml(resultFile)
                     ' hasResult depends only on the result file. A missing settings file is
                     ' skipped without any message.
                     hasResult = True
@@ -435,8 +435,8 @@ Partial Public Class ExportTaskPage
             End Try
 
             If hasResult Then
-                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.GetExportProcessResult().ListProcessStatistics
+                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.GetExportProcessResult().TaskProcessDetails
 
                 Dim detailsRow As ExportProcessResult.TaskProcessDetailsRow = Nothing
                 Dim remainingLibraries As Int32 = 0
@@ -684,7 +684,7 @@ Partial Public Class ExportTaskPage
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
-                    taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
+                    taskData.GetExportProcessResult().ReadXml(resultFile)
                     hasResult = True
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
@@ -697,8 +697,8 @@ Partial Public Class ExportTaskPage
             End Try
 
             If hasResult Then
-                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.GetExportProcessResult().ListProcessStatistics
+                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.GetExportProcessResult().TaskProcessDetails
 
                 Dim detailsRow As ExportProcessResult.TaskProcessDetailsRow = Nothing
 
@@ -1328,7 +1328,7 @@ Partial Public Class ExportTaskPage
                 taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
-                    taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
+                    taskData.GetExportProcessResult().ReadXml(resultFile)
                     hasResult = True
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
@@ -1341,8 +1341,8 @@ Partial Public Class ExportTaskPage
             End Try
 
             If hasResult Then
-                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                Dim statistics As ExportProcessResult.ListProcessStatisticsDataTable = taskData.GetExportProcessResult().ListProcessStatistics
+                Dim details As ExportProcessResult.TaskProcessDetailsDataTable = taskData.GetExportProcessResult().TaskProcessDetails
 
                 Dim detailsRow As ExportProcessResult.TaskProcessDetailsRow = Nothing
 

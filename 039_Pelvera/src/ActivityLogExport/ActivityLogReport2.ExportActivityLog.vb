@@ -30,7 +30,7 @@ Namespace ActivityLogExport
                     Dim projectSettingsFilePath As String = ActivityLogPath & Strings2.hhv()
 
                     If System.IO.File.Exists(exportProcessDocumentFilePath) Then
-                        spContext.__nbc1a773b0e78cf16b97ba48a().ReadXml(exportProcessDocumentFilePath)
+                        spContext.GetExportProcessResult().ReadXml(exportProcessDocumentFilePath)
                         ' The flag is set only after ReadXml returns, so a throw while reading
                         ' leaves it False. A failure reading the later two files leaves it True,
                         ' and the report goes on with whatever was loaded.
@@ -56,8 +56,8 @@ Namespace ActivityLogExport
                 ' replaces the whole report even if the other two files loaded.
                 If exportProcessFileLoaded Then
                     ''Get The DataTables(Export Process Result and Library Settings) 
-                    Dim listProcessStatisticsDt As ExportProcessResult.ListProcessStatisticsDataTable = spContext.__nbc1a773b0e78cf16b97ba48a().ListProcessStatistics
-                    Dim taskProcessDetailsDt As ExportProcessResult.TaskProcessDetailsDataTable = spContext.__nbc1a773b0e78cf16b97ba48a().TaskProcessDetails
+                    Dim listProcessStatisticsDt As ExportProcessResult.ListProcessStatisticsDataTable = spContext.GetExportProcessResult().ListProcessStatistics
+                    Dim taskProcessDetailsDt As ExportProcessResult.TaskProcessDetailsDataTable = spContext.GetExportProcessResult().TaskProcessDetails
                     Dim taskProcessDetailsDr As ExportProcessResult.TaskProcessDetailsRow = Nothing
                     ' Nothing assigned to a value type gives its default, 0 or False.
                     Dim totalTaskErrorCount As Integer = Nothing

@@ -458,7 +458,7 @@ Namespace ActivityLogExport
             Return _processResult
         End Function
 
-        Public Function __nbc1a773b0e78cf16b97ba48a() As ExportProcessResult
+        Public Function GetExportProcessResult() As ExportProcessResult
             Return _processResult
         End Function
 
