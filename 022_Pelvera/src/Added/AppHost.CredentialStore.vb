@@ -108,7 +108,7 @@ Namespace AppHost
         End Function
 
         ' Under the names that the export wizard's credential pages (hashed names) calls.
-        Public Shared Function __n64860a891997523dc3945f89(ByVal profileName As String) As Boolean
+        Public Shared Function ProfileExists(ByVal profileName As String) As Boolean
             Return ProfileManagerBase.IsProfileExists(profileName)
         End Function
 

@@ -29,7 +29,7 @@ Namespace AppEnvironmentHost
         End Function
 
         ''' <summary>True when a profile of that name is stored.</summary>
-        Public Shared Function __n64860a891997523dc3945f89(ByVal profileName As String) As Boolean
+        Public Shared Function ProfileExists(ByVal profileName As String) As Boolean
             Return IsProfileExists(profileName)
         End Function
 

@@ -109,7 +109,7 @@ Public Class CredentialsForm
                 ' Checking this option raises CheckedChanged, which enables txtPassword; the Focus
                 ' call below would have no effect on a disabled box.
                 optUseUserContext.Checked = True
-                If AppEnvironmentHost.ProfileHelper.__n64860a891997523dc3945f89(profileName) Then
+                If AppEnvironmentHost.ProfileHelper.ProfileExists(profileName) Then
                     SetSelectedProfile(ProfileList, profileName)
                     ' Text must be set before Tag, because the TextChanged handler clears Tag and
                     ' would undo the marker.

@@ -360,7 +360,7 @@ Namespace ExportWizard
                             MixedCurrentUserRadio.Checked = True
                             MixedWarningIcon.Visible = False
                             MixedWarningIcon.Tag = String.Empty
-                        ElseIf AppHost.CredentialStore.__n64860a891997523dc3945f89(username) Then
+                        ElseIf AppHost.CredentialStore.ProfileExists(username) Then
                             MixedCustomUserRadio.Checked = True
                             MixedWarningIcon.Visible = False
                             MixedWarningIcon.Tag = String.Empty
@@ -389,7 +389,7 @@ Namespace ExportWizard
                             DestinationWarningIcon.Tag = String.Empty
                         Else
                             CustomUserRadio.Checked = True
-                            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentTask.SourceSite.UserContextName) Then
+                            If AppHost.CredentialStore.ProfileExists(currentTask.SourceSite.UserContextName) Then
                                 SourceWarningIcon.Visible = False
                                 SourceWarningIcon.Tag = String.Empty
                                 SelectProfile(SourceAccountCombo, currentTask.SourceSite.UserContextName)
@@ -403,7 +403,7 @@ Namespace ExportWizard
                                 SourceAccountCombo.SelectedIndex = -1
                                 SelectProfile(SourceAccountCombo, currentTask.SourceSite.UserContextName)
                             End If
-                            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentTask.DestinationSite.UserContextName) Then
+                            If AppHost.CredentialStore.ProfileExists(currentTask.DestinationSite.UserContextName) Then
                                 DestinationWarningIcon.Visible = False
                                 DestinationWarningIcon.Tag = String.Empty
                                 SelectProfile(DestinationAccountCombo, currentTask.DestinationSite.UserContextName)
@@ -447,14 +447,14 @@ Namespace ExportWizard
                             currentTask.SourceSite.SaveCredential = True
                             ' This only writes a log entry. The chosen name is saved whether or
                             ' not these checks pass.
-                            If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(sourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(sourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(sourceUser) Then
+                            If Not AppHost.CredentialStore.ProfileExists(sourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(sourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(sourceUser) Then
                                 Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsk(), sourceUser)
                             End If
                             destinationUser = DestinationAccountCombo.Text
                             currentTask.DestinationSite.UseCurrentlyLoggedOnUser = False
                             currentTask.DestinationSite.UserContextName = destinationUser
                             currentTask.DestinationSite.SaveCredential = True
-                            If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(destinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(destinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(destinationUser) Then
+                            If Not AppHost.CredentialStore.ProfileExists(destinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(destinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(destinationUser) Then
                                 Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsl(), destinationUser)
                             End If
                         End If
@@ -483,7 +483,7 @@ Namespace ExportWizard
                                 currentTask.DestinationSite.UserContextName = MixedAccountCombo.Text
                                 currentTask.DestinationSite.SaveCredential = True
                                 mixedDestinationUser = MixedAccountCombo.Text
-                                If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(mixedDestinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedDestinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedDestinationUser) Then
+                                If Not AppHost.CredentialStore.ProfileExists(mixedDestinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedDestinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedDestinationUser) Then
                                     Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsm(), mixedDestinationUser)
                                 End If
                             End If
@@ -500,7 +500,7 @@ Namespace ExportWizard
                                 currentTask.SourceSite.UserContextName = MixedAccountCombo.Text
                                 currentTask.SourceSite.SaveCredential = True
                                 mixedSourceUser = MixedAccountCombo.Text
-                                If Not AppHost.CredentialStore.__n64860a891997523dc3945f89(mixedSourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedSourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedSourceUser) Then
+                                If Not AppHost.CredentialStore.ProfileExists(mixedSourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedSourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedSourceUser) Then
                                     Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsm(), mixedSourceUser)
                                 End If
                             End If

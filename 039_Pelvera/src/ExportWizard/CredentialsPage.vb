@@ -78,7 +78,7 @@ Partial Friend Class CredentialsPage
                     ' typed, so nothing is written to CredentialStore.
                     Me.SourcePasswordBox.Text = Strings2.duv()
                     Me.SourcePasswordBox.Tag = Strings2.duw()
-                ElseIf AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.siteSettings.SourceSite.UserContextName) Then
+                ElseIf AppHost.CredentialStore.ProfileExists(Me.siteSettings.SourceSite.UserContextName) Then
                     ' Selecting the item raises SourceUserCombo_SelectedIndexChanged. That handler
                     ' runs the same store check and sets the password box again.
                     Me.SelectComboItem(Me.SourceUserCombo, Me.siteSettings.SourceSite.UserContextName)
@@ -110,7 +110,7 @@ Partial Friend Class CredentialsPage
                     Me.DestinationUserCombo.Text = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
                     Me.DestinationPasswordBox.Text = Strings2.duv()
                     Me.DestinationPasswordBox.Tag = Strings2.duw()
-                ElseIf AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.siteSettings.DestinationSite.UserContextName) Then
+                ElseIf AppHost.CredentialStore.ProfileExists(Me.siteSettings.DestinationSite.UserContextName) Then
                     Me.SelectComboItem(Me.DestinationUserCombo, Me.siteSettings.DestinationSite.UserContextName)
                     Me.DestinationPasswordBox.Text = Strings2.duv()
                     Me.DestinationPasswordBox.Tag = Strings2.duw()
@@ -173,9 +173,9 @@ Partial Friend Class CredentialsPage
                     userName = Me.SourceUserCombo.Text
                     password = Me.SourcePasswordBox.Text
                     ' Only a typed password reaches CredentialStore. Which of the two store calls
-                    ' runs depends on the result of __n64860a891997523dc3945f89 for the name.
+                    ' runs depends on the result of ProfileExists for the name.
                     If String.Compare(Strings2.duv(), password, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
-                        If AppHost.CredentialStore.__n64860a891997523dc3945f89(userName) Then
+                        If AppHost.CredentialStore.ProfileExists(userName) Then
                             AppHost.CredentialStore.__n0b651af0cda3c043356d4578(userName, password)
                         Else
                             AppHost.CredentialStore.rUPwU(userName, password)
@@ -224,7 +224,7 @@ Partial Friend Class CredentialsPage
                     userName = Me.DestinationUserCombo.Text
                     password = Me.DestinationPasswordBox.Text
                     If String.Compare(Strings2.duv(), password, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
-                        If AppHost.CredentialStore.__n64860a891997523dc3945f89(userName) Then
+                        If AppHost.CredentialStore.ProfileExists(userName) Then
                             AppHost.CredentialStore.__n0b651af0cda3c043356d4578(userName, password)
                         Else
                             AppHost.CredentialStore.rUPwU(userName, password)
@@ -295,7 +295,7 @@ Partial Friend Class CredentialsPage
     Private Sub SourceUserCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceUserCombo.SelectedIndexChanged
         ' For a name the store reports, the password box is filled with duv, so Save keeps the
         ' stored password.
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.SourceUserCombo.Text) Then
+        If AppHost.CredentialStore.ProfileExists(Me.SourceUserCombo.Text) Then
             Me.SelectComboItem(Me.SourceUserCombo, Me.SourceUserCombo.Text)
             Me.SourcePasswordBox.Text = Strings2.duv()
             Me.SourcePasswordBox.Tag = Strings2.duw()
@@ -314,7 +314,7 @@ Partial Friend Class CredentialsPage
         Me.IsDirty = True
     End Sub
     Private Sub DestinationUserCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationUserCombo.SelectedIndexChanged
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(Me.DestinationUserCombo.Text) Then
+        If AppHost.CredentialStore.ProfileExists(Me.DestinationUserCombo.Text) Then
             Me.SelectComboItem(Me.DestinationUserCombo, Me.DestinationUserCombo.Text)
             Me.DestinationPasswordBox.Text = Strings2.duv()
             Me.DestinationPasswordBox.Tag = Strings2.duw()

@@ -67,7 +67,7 @@ Friend Class SiteCredentialsPage
             DestinationUserComboBox.Text = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
             PopulateUserLists()
             'Populate source site credential info.
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentSettings.SourceSite.UserContextName) Then
+            If AppHost.CredentialStore.ProfileExists(currentSettings.SourceSite.UserContextName) Then
                 SelectUser(SourceUserComboBox, currentSettings.SourceSite.UserContextName)
                 ' This is placeholder text, not the stored password. Save looks for it to decide
                 ' whether the password was edited.
@@ -77,7 +77,7 @@ Friend Class SiteCredentialsPage
                 SourceUserComboBox.Text = currentSettings.SourceSite.UserContextName
             End If
             'Populate destination site credential info.
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(currentSettings.DestinationSite.UserContextName) Then
+            If AppHost.CredentialStore.ProfileExists(currentSettings.DestinationSite.UserContextName) Then
                 SelectUser(DestinationUserComboBox, currentSettings.DestinationSite.UserContextName)
                 DestinationPasswordBox.Text = Strings2.duv()
                 DestinationPasswordBox.Tag = Strings2.duw()
@@ -114,7 +114,7 @@ Friend Class SiteCredentialsPage
 
             ' A name already in the store has its password updated. Any other name is added with
             ' whatever password was typed, including an empty one.
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(usernameOld) Then
+            If AppHost.CredentialStore.ProfileExists(usernameOld) Then
                 ' A password equal to the placeholder text that Load shows, ignoring case, counts
                 ' as unchanged, so the stored password is kept rather than overwritten with the
                 ' placeholder.
@@ -135,7 +135,7 @@ Friend Class SiteCredentialsPage
             currentSettings.DestinationSite.JTTHxZ = False
             currentSettings.DestinationSite.Provider = StsProvider.SharePoint
 
-            If AppHost.CredentialStore.__n64860a891997523dc3945f89(usernameOld) Then
+            If AppHost.CredentialStore.ProfileExists(usernameOld) Then
                 If (String.Compare(Strings2.duv(), passwordOld, StringComparison.InvariantCultureIgnoreCase) <> 0) Then
                     AppHost.CredentialStore.__n0b651af0cda3c043356d4578(usernameOld, passwordOld)
                 End If
@@ -241,7 +241,7 @@ Friend Class SiteCredentialsPage
     Private Sub SourceUserComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceUserComboBox.SelectedIndexChanged
         ' Choosing a stored account shows the placeholder again, so leaving the password untouched
         ' keeps the stored one.
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(SourceUserComboBox.Text) Then
+        If AppHost.CredentialStore.ProfileExists(SourceUserComboBox.Text) Then
             SelectUser(SourceUserComboBox, SourceUserComboBox.Text)
             SourcePasswordBox.Text = Strings2.duv()
             SourcePasswordBox.Tag = Strings2.duw()
@@ -263,7 +263,7 @@ Friend Class SiteCredentialsPage
     End Sub
 
     Private Sub DestinationUserComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationUserComboBox.SelectedIndexChanged
-        If AppHost.CredentialStore.__n64860a891997523dc3945f89(DestinationUserComboBox.Text) Then
+        If AppHost.CredentialStore.ProfileExists(DestinationUserComboBox.Text) Then
             SelectUser(DestinationUserComboBox, DestinationUserComboBox.Text)
             DestinationPasswordBox.Text = Strings2.duv()
             DestinationPasswordBox.Tag = Strings2.duw()

@@ -80,7 +80,7 @@ Partial Friend Class DatabaseSettingsPage
 
                 settings.GetSite().__na82d5fee241cf9494a939147(True)
 
-                If ApplicationHost.ProfileStore.__n64860a891997523dc3945f89(dbName) = True Then
+                If ApplicationHost.ProfileStore.ProfileExists(dbName) = True Then
 
                     ' A password equal to the value placed in the box on profile selection is
                     ' taken as unchanged and is not written to the store. The comparison ignores

@@ -102,7 +102,7 @@ Partial Public Class WebServiceVerifyForm
                     ' profile is picked. That value, together with a known profile name, means the
                     ' saved credential is used instead of the typed text.
                     If ((String.Compare(ResourceStrings.bfu(), PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0) _
-                    And (CredentialStore.__n64860a891997523dc3945f89(uNameDomain))) Then
+                    And (CredentialStore.ProfileExists(uNameDomain))) Then
 
                         mCredential = CredentialStore.__n09be94e686474b4080022170(uNameDomain)
                     Else
