@@ -124,7 +124,7 @@ Namespace AppHost
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 
-        Public Shared Function __n9326507cb5b36068b7c4efee(ByVal sortAsListed As Boolean) As String()
+        Public Shared Function GetStoredProfileNames(ByVal sortAsListed As Boolean) As String()
             Return ProfileManagerBase.GetProfiles(sortAsListed)
         End Function
 

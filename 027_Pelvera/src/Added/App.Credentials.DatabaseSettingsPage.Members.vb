@@ -13,7 +13,7 @@
 '   TaskWizardForm.Credential (App.Wizard.WizardForm.ChosenCredential = TaskWizardForm's Credential); LastConnectionMessage = the last connection
 '   run's message (its error, else its warning);
 ' - ProfileStore: ProfileExists = ContainsUser, __n0b651af0cda3c043356d4578 = UpdatePassword, StoreProfile =
-'   AddUser, __n9326507cb5b36068b7c4efee = GetUserNames (016's profile store);
+'   AddUser, GetStoredProfileNames = GetUserNames (016's profile store);
 ' - __ncc4788e0565f8959b622c539.DatabaseConnection: __nf0aee4889e3db025d72c081c(source, credentials) creates it,
 '   __n68aed4600cc9c8d162cf71fc opens it: a source location that is no folder or file is refused (ApplicationException,
 '   the page's warning); Pelvera.DocKIT.Importing.FRXSASpaTOH = the source (its location). The page never sets its
@@ -118,7 +118,7 @@ Namespace ApplicationHost
             Return AddUser(userName, password)
         End Function
 
-        Public Shared Function __n9326507cb5b36068b7c4efee() As String()
+        Public Shared Function GetStoredProfileNames() As String()
             Return GetUserNames()
         End Function
 

@@ -14,7 +14,7 @@ Namespace AppEnvironmentHost
         End Function
 
         ''' <summary>The names of the stored profiles (CredentialsForm's list).</summary>
-        Public Shared Function __n9326507cb5b36068b7c4efee(ByVal sortAsListed As Boolean) As String()
+        Public Shared Function GetStoredProfileNames(ByVal sortAsListed As Boolean) As String()
             Return GetProfiles(sortAsListed)
         End Function
 

@@ -125,7 +125,7 @@ Public Class CredentialsForm
 
     Private Sub PopulateCredentials()
         ProfileList.Items.Clear()
-        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.__n9326507cb5b36068b7c4efee(False))
+        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.GetStoredProfileNames(False))
     End Sub
 
     Private Sub SetSelectedProfile(ByVal cmb As ComboBox, ByVal ProfileName As String)

@@ -156,7 +156,7 @@ Public Class UserImportForm
     Private Sub FillProfileList()
         ProfileList.Items.Clear()
         ProfileList.Items.Add(UiText.dtb())
-        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.__n9326507cb5b36068b7c4efee(False))
+        ProfileList.Items.AddRange(AppEnvironmentHost.ProfileHelper.GetStoredProfileNames(False))
         ProfileList.SelectedIndex = 0
     End Sub
 

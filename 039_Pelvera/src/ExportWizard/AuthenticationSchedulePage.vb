@@ -1092,7 +1092,7 @@ Namespace ExportWizard
         End Sub
 
         Private Sub LoadCredentialProfiles()
-            Dim credNames() As String = AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(True)
+            Dim credNames() As String = AppHost.CredentialStore.GetStoredProfileNames(True)
 
             Me.MixedAccountCombo.Items.Clear()
             Me.MixedAccountCombo.Items.AddRange(credNames)

@@ -342,9 +342,9 @@ Partial Friend Class CredentialsPage
     ''' </summary>
     Private Sub RefreshUserLists()
         Me.SourceUserCombo.Items.Clear()
-        Me.SourceUserCombo.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        Me.SourceUserCombo.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
         Me.DestinationUserCombo.Items.Clear()
-        Me.DestinationUserCombo.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        Me.DestinationUserCombo.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
     End Sub
     Private Sub SelectComboItem(combo As ComboBox, text As String)
         Try

@@ -194,9 +194,9 @@ Friend Class SiteCredentialsPage
 
     Private Sub PopulateUserLists()
         SourceUserComboBox.Items.Clear()
-        SourceUserComboBox.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        SourceUserComboBox.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
         DestinationUserComboBox.Items.Clear()
-        DestinationUserComboBox.Items.AddRange(AppHost.CredentialStore.__n9326507cb5b36068b7c4efee(False))
+        DestinationUserComboBox.Items.AddRange(AppHost.CredentialStore.GetStoredProfileNames(False))
     End Sub
 
     Private Sub SelectUser(ByVal combobox As ComboBox, ByVal username As String)

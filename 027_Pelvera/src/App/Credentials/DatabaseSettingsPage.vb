@@ -243,7 +243,7 @@ Partial Friend Class DatabaseSettingsPage
 
     Private Sub LoadProfiles()
         Me.ProfileComboBox.Items.Clear()
-        Me.ProfileComboBox.Items.AddRange(ApplicationHost.ProfileStore.__n9326507cb5b36068b7c4efee())
+        Me.ProfileComboBox.Items.AddRange(ApplicationHost.ProfileStore.GetStoredProfileNames())
 
     End Sub
 

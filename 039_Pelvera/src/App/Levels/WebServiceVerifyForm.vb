@@ -172,7 +172,7 @@ Partial Public Class WebServiceVerifyForm
 
     Private Sub LoadProfiles()
         ProfileList.Items.Clear()
-        ProfileList.Items.AddRange(CredentialStore.__n9326507cb5b36068b7c4efee())
+        ProfileList.Items.AddRange(CredentialStore.GetStoredProfileNames())
     End Sub
 
     ''' <summary>
