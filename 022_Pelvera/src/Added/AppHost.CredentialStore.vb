@@ -112,7 +112,7 @@ Namespace AppHost
             Return ProfileManagerBase.IsProfileExists(profileName)
         End Function
 
-        Public Shared Function __n0b651af0cda3c043356d4578(ByVal profileName As String, ByVal password As String) As Boolean
+        Public Shared Function UpdateProfilePassword(ByVal profileName As String, ByVal password As String) As Boolean
             Return UpdateCredentialInternal(profileName, password)
         End Function
 

@@ -12,7 +12,7 @@
 '   credentials (the default account's, or the profile's name and password), handed to the form as the twin hands
 '   TaskWizardForm.Credential (App.Wizard.WizardForm.ChosenCredential = TaskWizardForm's Credential); LastConnectionMessage = the last connection
 '   run's message (its error, else its warning);
-' - ProfileStore: ProfileExists = ContainsUser, __n0b651af0cda3c043356d4578 = UpdatePassword, StoreProfile =
+' - ProfileStore: ProfileExists = ContainsUser, UpdateProfilePassword = UpdatePassword, StoreProfile =
 '   AddUser, GetStoredProfileNames = GetUserNames (016's profile store);
 ' - __ncc4788e0565f8959b622c539.DatabaseConnection: __nf0aee4889e3db025d72c081c(source, credentials) creates it,
 '   __n68aed4600cc9c8d162cf71fc opens it: a source location that is no folder or file is refused (ApplicationException,
@@ -110,7 +110,7 @@ Namespace ApplicationHost
             Return ContainsUser(userName)
         End Function
 
-        Public Shared Function __n0b651af0cda3c043356d4578(ByVal userName As String, ByVal password As String) As Boolean
+        Public Shared Function UpdateProfilePassword(ByVal userName As String, ByVal password As String) As Boolean
             Return UpdatePassword(userName, password)
         End Function
 

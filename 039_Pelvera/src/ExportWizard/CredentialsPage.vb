@@ -176,7 +176,7 @@ Partial Friend Class CredentialsPage
                     ' runs depends on the result of ProfileExists for the name.
                     If String.Compare(Strings2.duv(), password, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
                         If AppHost.CredentialStore.ProfileExists(userName) Then
-                            AppHost.CredentialStore.__n0b651af0cda3c043356d4578(userName, password)
+                            AppHost.CredentialStore.UpdateProfilePassword(userName, password)
                         Else
                             AppHost.CredentialStore.rUPwU(userName, password)
                         End If
@@ -225,7 +225,7 @@ Partial Friend Class CredentialsPage
                     password = Me.DestinationPasswordBox.Text
                     If String.Compare(Strings2.duv(), password, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
                         If AppHost.CredentialStore.ProfileExists(userName) Then
-                            AppHost.CredentialStore.__n0b651af0cda3c043356d4578(userName, password)
+                            AppHost.CredentialStore.UpdateProfilePassword(userName, password)
                         Else
                             AppHost.CredentialStore.rUPwU(userName, password)
                         End If

@@ -119,7 +119,7 @@ Friend Class SiteCredentialsPage
                 ' as unchanged, so the stored password is kept rather than overwritten with the
                 ' placeholder.
                 If (String.Compare(Strings2.duv(), passwordOld, StringComparison.InvariantCultureIgnoreCase) <> 0) Then
-                    AppHost.CredentialStore.__n0b651af0cda3c043356d4578(usernameOld, passwordOld)
+                    AppHost.CredentialStore.UpdateProfilePassword(usernameOld, passwordOld)
                 End If
             Else
                 AppHost.CredentialStore.StoreProfile(usernameOld, passwordOld)
@@ -137,7 +137,7 @@ Friend Class SiteCredentialsPage
 
             If AppHost.CredentialStore.ProfileExists(usernameOld) Then
                 If (String.Compare(Strings2.duv(), passwordOld, StringComparison.InvariantCultureIgnoreCase) <> 0) Then
-                    AppHost.CredentialStore.__n0b651af0cda3c043356d4578(usernameOld, passwordOld)
+                    AppHost.CredentialStore.UpdateProfilePassword(usernameOld, passwordOld)
                 End If
             Else
                 AppHost.CredentialStore.StoreProfile(usernameOld, passwordOld)

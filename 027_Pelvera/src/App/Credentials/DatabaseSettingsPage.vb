@@ -87,7 +87,7 @@ Partial Friend Class DatabaseSettingsPage
                     ' case.
                     If pwd.Equals(Global.App.Wizard.Strings2.crz(), StringComparison.InvariantCultureIgnoreCase) = False Then
 
-                        ApplicationHost.ProfileStore.__n0b651af0cda3c043356d4578(dbName, pwd)
+                        ApplicationHost.ProfileStore.UpdateProfilePassword(dbName, pwd)
 
                     End If
 
