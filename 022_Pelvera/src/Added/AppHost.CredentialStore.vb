@@ -93,7 +93,7 @@ Namespace AppHost
 
         ' Under the names that the publish wizard's accounts page calls.
         ''' <summary>True when an account name was given.</summary>
-        Public Shared Function __ne53a97dc645d50aa04606784(ByVal userName As String) As Boolean
+        Public Shared Function HasUserName(ByVal userName As String) As Boolean
             Return Not String.IsNullOrEmpty(userName)
         End Function
 

@@ -447,14 +447,14 @@ Namespace ExportWizard
                             currentTask.SourceSite.SaveCredential = True
                             ' This only writes a log entry. The chosen name is saved whether or
                             ' not these checks pass.
-                            If Not AppHost.CredentialStore.ProfileExists(sourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(sourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(sourceUser) Then
+                            If Not AppHost.CredentialStore.ProfileExists(sourceUser) AndAlso AppHost.CredentialStore.HasUserName(sourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(sourceUser) Then
                                 Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsk(), sourceUser)
                             End If
                             destinationUser = DestinationAccountCombo.Text
                             currentTask.DestinationSite.UseCurrentlyLoggedOnUser = False
                             currentTask.DestinationSite.UserContextName = destinationUser
                             currentTask.DestinationSite.SaveCredential = True
-                            If Not AppHost.CredentialStore.ProfileExists(destinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(destinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(destinationUser) Then
+                            If Not AppHost.CredentialStore.ProfileExists(destinationUser) AndAlso AppHost.CredentialStore.HasUserName(destinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(destinationUser) Then
                                 Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsl(), destinationUser)
                             End If
                         End If
@@ -483,7 +483,7 @@ Namespace ExportWizard
                                 currentTask.DestinationSite.UserContextName = MixedAccountCombo.Text
                                 currentTask.DestinationSite.SaveCredential = True
                                 mixedDestinationUser = MixedAccountCombo.Text
-                                If Not AppHost.CredentialStore.ProfileExists(mixedDestinationUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedDestinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedDestinationUser) Then
+                                If Not AppHost.CredentialStore.ProfileExists(mixedDestinationUser) AndAlso AppHost.CredentialStore.HasUserName(mixedDestinationUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedDestinationUser) Then
                                     Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsm(), mixedDestinationUser)
                                 End If
                             End If
@@ -500,7 +500,7 @@ Namespace ExportWizard
                                 currentTask.SourceSite.UserContextName = MixedAccountCombo.Text
                                 currentTask.SourceSite.SaveCredential = True
                                 mixedSourceUser = MixedAccountCombo.Text
-                                If Not AppHost.CredentialStore.ProfileExists(mixedSourceUser) AndAlso AppHost.CredentialStore.__ne53a97dc645d50aa04606784(mixedSourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedSourceUser) Then
+                                If Not AppHost.CredentialStore.ProfileExists(mixedSourceUser) AndAlso AppHost.CredentialStore.HasUserName(mixedSourceUser) AndAlso Not AppHost.CredentialStore.IsCurrentUser(mixedSourceUser) Then
                                     Logging.LogManager.GetLogger().WriteToLog(Strings2.ªҐ(), Strings2.fsj(), Strings2.fsm(), mixedSourceUser)
                                 End If
                             End If
