@@ -14,7 +14,7 @@
 '   run's message (its error, else its warning);
 ' - ProfileStore: ProfileExists = ContainsUser, UpdateProfilePassword = UpdatePassword, StoreProfile =
 '   AddUser, GetStoredProfileNames = GetUserNames (016's profile store);
-' - __ncc4788e0565f8959b622c539.DatabaseConnection: __nf0aee4889e3db025d72c081c(source, credentials) creates it,
+' - __ncc4788e0565f8959b622c539.DatabaseConnection: Create(source, credentials) creates it,
 '   __n68aed4600cc9c8d162cf71fc opens it: a source location that is no folder or file is refused (ApplicationException,
 '   the page's warning); Pelvera.DocKIT.Importing.FRXSASpaTOH = the source (its location). The page never sets its
 '   source (its half that would is in no file), so a run is refused with that warning.
@@ -28,7 +28,7 @@ Namespace __ncc4788e0565f8959b622c539
         Private _source As Pelvera.DocKIT.Importing.FRXSASpaTOH
         Private _credentials As Net.ICredentials
 
-        Public Shared Function __nf0aee4889e3db025d72c081c(ByVal source As Pelvera.DocKIT.Importing.FRXSASpaTOH, ByVal credentials As Net.ICredentials) As DatabaseConnection
+        Public Shared Function Create(ByVal source As Pelvera.DocKIT.Importing.FRXSASpaTOH, ByVal credentials As Net.ICredentials) As DatabaseConnection
             Return New DatabaseConnection With {._source = source, ._credentials = credentials}
         End Function
 

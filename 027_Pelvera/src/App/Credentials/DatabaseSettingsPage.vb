@@ -208,7 +208,7 @@ Partial Friend Class DatabaseSettingsPage
 
             End If
 
-            Me.connection = __ncc4788e0565f8959b622c539.DatabaseConnection.__nf0aee4889e3db025d72c081c(Me.importSource, Me.ChosenCredentials)
+            Me.connection = __ncc4788e0565f8959b622c539.DatabaseConnection.Create(Me.importSource, Me.ChosenCredentials)
 
             ' If this throws, the new connection is released and cleared.
             Try
