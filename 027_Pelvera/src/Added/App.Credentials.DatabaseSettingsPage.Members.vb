@@ -15,7 +15,7 @@
 ' - ProfileStore: ProfileExists = ContainsUser, UpdateProfilePassword = UpdatePassword, StoreProfile =
 '   AddUser, GetStoredProfileNames = GetUserNames (016's profile store);
 ' - __ncc4788e0565f8959b622c539.DatabaseConnection: Create(source, credentials) creates it,
-'   __n68aed4600cc9c8d162cf71fc opens it: a source location that is no folder or file is refused (ApplicationException,
+'   Open opens it: a source location that is no folder or file is refused (ApplicationException,
 '   the page's warning); Pelvera.DocKIT.Importing.FRXSASpaTOH = the source (its location). The page never sets its
 '   source (its half that would is in no file), so a run is refused with that warning.
 Imports System.Runtime.CompilerServices
@@ -33,7 +33,7 @@ Namespace __ncc4788e0565f8959b622c539
         End Function
 
         ''' <summary>Opens the connection: its source must be a folder or file that is there.</summary>
-        Public Sub __n68aed4600cc9c8d162cf71fc()
+        Public Sub Open()
             Dim location As String = If(_source Is Nothing, String.Empty, _source.Location)
             If Not (System.IO.Directory.Exists(location) OrElse System.IO.File.Exists(location)) Then
                 Throw New ApplicationException(location)

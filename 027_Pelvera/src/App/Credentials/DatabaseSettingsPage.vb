@@ -212,7 +212,7 @@ Partial Friend Class DatabaseSettingsPage
 
             ' If this throws, the new connection is released and cleared.
             Try
-                connection.__n68aed4600cc9c8d162cf71fc()
+                connection.Open()
             Catch
                 Me.connection.Dispose()
                 Me.connection = Nothing
