@@ -817,7 +817,7 @@ namespace ListExport
                     rb(), qw, ExportSettings.SourceSite.Provider, OVau3Z);
                 requestManager.SetConnectionType(ConnectionType.REMOTING);
                 var mes = string.Empty;
-                searchClient = requestManager.__nf0aee4889e3db025d72c081c(siteUrl,
+                searchClient = requestManager.ConnectToWeb(siteUrl,
                     ref mes);
 
 

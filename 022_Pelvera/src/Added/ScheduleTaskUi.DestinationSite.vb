@@ -67,7 +67,7 @@ Namespace __n8831e52a606fea458d2c00e5
         End Sub
 
         ''' <summary>Connects to the web at a URL; a web that can't be opened throws, with the cause inside.</summary>
-        Public Shadows Function __nf0aee4889e3db025d72c081c(ByVal url As String, Optional ByRef fileUrl As String = "") As RemoteSite
+        Public Shadows Function ConnectToWeb(ByVal url As String, Optional ByRef fileUrl As String = "") As RemoteSite
             Dim web As SPWeb
             Try
                 web = Connect(url, fileUrl)

@@ -376,7 +376,7 @@ Public Class DestinationSitePage
 
                 connection = New __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(Me.credentials, ExportTaskViews.ap.acp, Me.settings.DestinationSite.Provider, Nothing)
                 connection.__nbe77dc7caabf86a53b982f21(Me.settings.DestinationSite.UseCsomApi)
-                Me.remoteSite = connection.__nf0aee4889e3db025d72c081c(siteUrl, "")
+                Me.remoteSite = connection.ConnectToWeb(siteUrl, "")
                 ' The URL reported by the server replaces the stored URL. ConnectToSite also puts
                 ' this value in the Tag as the connected marker.
                 Me.settings.DestinationSite.URL = Me.remoteSite.__n35486bd99d56c30be7b46863

@@ -232,7 +232,7 @@ namespace ListUpdaterEngine
             string error = "";
             try
             {
-                reader = connection.__nf0aee4889e3db025d72c081c(fileName, ref error, null);
+                reader = connection.ConnectToWeb(fileName, ref error, null);
                 reader.xv51Z(gn.Metadata.AllowFillInSettings);
 
                 document = reader.wcqjtZ(fileName);

@@ -160,7 +160,7 @@ namespace ListUpdaterEngine
             string errorMessage = ""; 
             try
             {
-                site = processor.__nf0aee4889e3db025d72c081c(listUrl, ref errorMessage);
+                site = processor.ConnectToWeb(listUrl, ref errorMessage);
                 site.xv51Z(fl.Metadata.AllowFillInSettings);
                 listObject = site.wcqjtZ(listUrl);
 

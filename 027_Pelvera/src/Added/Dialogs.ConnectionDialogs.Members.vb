@@ -44,7 +44,7 @@ Namespace ConnectionTypes
         End Sub
 
         ''' <summary>Connect: the site's web, Nothing when the site can't be reached.</summary>
-        Public Function __nf0aee4889e3db025d72c081c(ByVal url As String, Optional ByRef fileUrl As String = "") As SiteItemInfo
+        Public Function ConnectToWeb(ByVal url As String, Optional ByRef fileUrl As String = "") As SiteItemInfo
             Dim web As SPWeb = Connect(url, fileUrl)
             If web Is Nothing Then Return Nothing
             _connectedUrl = web.Url

@@ -17,7 +17,7 @@ Namespace SharePointClientHost
         End Sub
 
         ''' <summary>Connect: the site's web (Nothing when the site can't be reached), the file URL back by reference.</summary>
-        Public Function __nf0aee4889e3db025d72c081c(ByVal url As String, Optional ByRef fileUrl As String = "", Optional ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater = Nothing) As SPWeb
+        Public Function ConnectToWeb(ByVal url As String, Optional ByRef fileUrl As String = "", Optional ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater = Nothing) As SPWeb
             Return Connect(url, fileUrl, updater)
         End Function
 

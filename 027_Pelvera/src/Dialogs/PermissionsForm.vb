@@ -297,7 +297,7 @@ Public Class PermissionsForm
                                     listItem.Dispose()
                                     listItem = Nothing
                                 End If
-                                listItem = _StatusStrip.__nf0aee4889e3db025d72c081c(TaskListRow(Strings2.cxh()).ToString(), "")
+                                listItem = _StatusStrip.ConnectToWeb(TaskListRow(Strings2.cxh()).ToString(), "")
                                 ' Rows that do not resolve to an item are skipped.
                                 If listItem IsNot Nothing Then
                                     Dim listContext As SiteContext = _AclReader.GetSiteContext(listItem.__n35486bd99d56c30be7b46863(), _SiteCredential)

@@ -124,7 +124,7 @@ Public Class SharePointConnectForm
                 MessageBox.Show(Strings2.dov(), Strings2.dow(), Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
             Else
                 aby = New ConnectionTypes.ClientConnection(spCredentials, ActivityExport.bs.ble(), StsProvider.None, Nothing)
-                Dim clientContext As ConnectionTypes.SiteContext = aby.__nf0aee4889e3db025d72c081c(SiteUrlBox.Text.Trim(), String.Empty).GetConnection().GetSiteContext()
+                Dim clientContext As ConnectionTypes.SiteContext = aby.ConnectToWeb(SiteUrlBox.Text.Trim(), String.Empty).GetConnection().GetSiteContext()
                 ' The chosen credentials are set on the context as well as on the connection.
                 clientContext.Credentials = spCredentials
                 If isMigrationActivity Then

@@ -169,7 +169,7 @@ Partial Public Class SsoDashboardForm
 
                     ' This is the trimmed URL passed by ConnectButton_Click.
                     siteUrl = DirectCast(e.ProcessStartInfo, String)
-                    isLoginPageErrorWSSSite = GlobalSoapConnectionManager.__nf0aee4889e3db025d72c081c(siteUrl, "", Nothing)
+                    isLoginPageErrorWSSSite = GlobalSoapConnectionManager.ConnectToWeb(siteUrl, "", Nothing)
 
                     If isLoginPageErrorWSSSite IsNot Nothing Then
 

@@ -342,7 +342,7 @@ Namespace CollectionModel
         Private connectedSite As Pelvera.SharePoint.Remoting.SPWeb
 
         ''' <summary>Connects to the site (the mapping templates window's list pickers).</summary>
-        Public Function __nf0aee4889e3db025d72c081c(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As __n9571a7e38acef1757c493517.SiteConnection
+        Public Function ConnectToWeb(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As __n9571a7e38acef1757c493517.SiteConnection
             connectedSite = Connect(url, fileUrl, updater)
             Return New __n9571a7e38acef1757c493517.SiteConnection(connectedSite)
         End Function

@@ -101,7 +101,7 @@ Namespace ReferenceSelection
 
         ''' <summary>Opens the site at the address.</summary>
         <Extension()>
-        Public Function __nf0aee4889e3db025d72c081c(ByVal client As SiteServices.SiteClient, ByVal url As String, ByVal fileUrl As String) As IRemoteSessionSource
+        Public Function ConnectToWeb(ByVal client As SiteServices.SiteClient, ByVal url As String, ByVal fileUrl As String) As IRemoteSessionSource
             Return New RemoteSession(client.OpenSite(url, fileUrl))
         End Function
 

@@ -463,7 +463,7 @@ Partial Public Class ReferenceSettingsDialog
             Dim objectType As RemoteObjectType = Nothing
             Dim client As SiteClient = New SiteClient(Me.credentials, ContextFactory.zy())
 
-            Me.ppyWz = client.__nf0aee4889e3db025d72c081c(webUrl, "")
+            Me.ppyWz = client.ConnectToWeb(webUrl, "")
             response = CType(Me.ppyWz.__n86160922911807d518cf89cb(webUrl, objectType), RemoteResponse)
 
             ' List results are used as they are. For form results, the fields are taken from the

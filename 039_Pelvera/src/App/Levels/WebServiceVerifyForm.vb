@@ -49,7 +49,7 @@ Partial Public Class WebServiceVerifyForm
                 mVerificationTask.SetMarqueeStyle(True)
                 mVerificationTask.__na8681e1addc28b345904a4d2(ResourceStrings.bfr())
                 ev = New SiteClient(mCredential, ContextFactory.zy())
-                ey = ev.__nf0aee4889e3db025d72c081c(mWebServiceUrl, "")
+                ey = ev.ConnectToWeb(mWebServiceUrl, "")
 
                 If (ey IsNot Nothing) Then
                     Try

@@ -252,7 +252,7 @@ namespace Pelvera.SPListX.Exporting
                 //// Getting the service from server
                 sapWrapper = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(serverName, GetPassword(), allScopes.SourceSite.Provider, connectionOptions);
                 string siteError = string.Empty;
-                siteConnection = sapWrapper.__nf0aee4889e3db025d72c081c(siteUrl, ref siteError);
+                siteConnection = sapWrapper.ConnectToWeb(siteUrl, ref siteError);
 
                 if (siteConnection != null)
                 {

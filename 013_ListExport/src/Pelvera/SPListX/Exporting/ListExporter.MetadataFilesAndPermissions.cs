@@ -26,7 +26,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         objectType = (Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType)(0);
                         string message = string.Empty;
-                        ppyWz = session.__nf0aee4889e3db025d72c081c(url, ref message, (WizardViews.__nf8556c77ce787ead4d373311)null);
+                        ppyWz = session.ConnectToWeb(url, ref message, (WizardViews.__nf8556c77ce787ead4d373311)null);
                         // This first tries the connection opened for this address. If that yields
                         // nothing, it falls back to the object resolver of the session.
                         remoteObject = ppyWz.__n86160922911807d518cf89cb(url, ref objectType);

@@ -397,7 +397,7 @@ namespace Pelvera.SPListX.Exporting
                 this.hv = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(gf, gi(), gh, hw.SourceSite.Provider, OVau3Z);
                 this.hv.SetConnectionType(ConnectionType.COM);
                 System.String errorMsg = String.Empty;
-                jw = hv.__nf0aee4889e3db025d72c081c(webUrl, ref errorMsg, null);
+                jw = hv.ConnectToWeb(webUrl, ref errorMsg, null);
                 if (jw != null)
                 {
                     if (jw.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP2007)

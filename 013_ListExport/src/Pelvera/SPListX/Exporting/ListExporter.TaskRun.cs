@@ -630,7 +630,7 @@ namespace Pelvera.SPListX.Exporting
                 objectType = (RemoteObjectType)0;
                 string eListManagersTempFileName = string.Empty;
 
-                ppyWz = requestManager.__nf0aee4889e3db025d72c081c(ListUrl, ref eListManagersTempFileName);
+                ppyWz = requestManager.ConnectToWeb(ListUrl, ref eListManagersTempFileName);
 
                 requestObject = ppyWz.__n86160922911807d518cf89cb(ListUrl, ref objectType);
 
