@@ -174,7 +174,7 @@ Namespace ListUpdaterEngine
         End Sub
 
         ''' <summary>Whether the web at a URL opens through the connection.</summary>
-        Public Shared Function __n68aed4600cc9c8d162cf71fc(ByVal url As String, ByVal connection As HttpRequestManager) As Boolean
+        Public Shared Function CanConnect(ByVal url As String, ByVal connection As HttpRequestManager) As Boolean
             Try
                 Return connection.Connect(url) IsNot Nothing
             Catch ex As Exception
