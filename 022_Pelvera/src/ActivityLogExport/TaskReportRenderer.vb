@@ -700,11 +700,11 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     End Sub
 
     Private Sub WriteRulesTable(ByVal objTasksettings As TaskSettings)
-        If objTasksettings.__n83d33623089bb70891c175df().ContentTable IsNot Nothing Then
+        If objTasksettings.GetUpdateItems().ContentTable IsNot Nothing Then
             ' The matching rows are only counted here. The lines written below are fixed and are
             ' not built from the rows, so the section appears only when at least one row matches
             ' the filter.
-            Dim Rules() As DataRow = objTasksettings.__n83d33623089bb70891c175df().ContentTable.Select(FormulaStrings.cfy())
+            Dim Rules() As DataRow = objTasksettings.GetUpdateItems().ContentTable.Select(FormulaStrings.cfy())
             If Rules.Length > 0 Then
                 Try
                     StartSection()
@@ -733,10 +733,10 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     End Sub
 
     Private Sub WriteFieldDetails(ByVal objTasksettings As TaskSettings)
-        If objTasksettings.__n83d33623089bb70891c175df().ContentTable IsNot Nothing Then
+        If objTasksettings.GetUpdateItems().ContentTable IsNot Nothing Then
             ' This uses the same pattern as WriteRulesTable, but with a different row filter and
             ' body line.
-            Dim Rules() As DataRow = objTasksettings.__n83d33623089bb70891c175df().ContentTable.Select(FormulaStrings.cfz())
+            Dim Rules() As DataRow = objTasksettings.GetUpdateItems().ContentTable.Select(FormulaStrings.cfz())
             If Rules.Length > 0 Then
                 Try
                     StartSection()

@@ -1678,9 +1678,9 @@ Partial Public Class ExportTaskPage
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
                 settings.SetPaginate(True)
-                settings.__n83d33623089bb70891c175df().FilterString = MessageText.ckv()
-                settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
-                dialog.dtw = settings.__n83d33623089bb70891c175df()
+                settings.GetUpdateItems().FilterString = MessageText.ckv()
+                settings.GetUpdateItems().Fields = MessageText.ckw()
+                dialog.dtw = settings.GetUpdateItems()
                 dialog.dtx = True
                 dialog.sACVt = True
                 dialog.xphEZZ = True
@@ -1694,9 +1694,9 @@ Partial Public Class ExportTaskPage
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
                 settings.SetPaginate(True)
-                settings.__n83d33623089bb70891c175df().FilterString = MessageText.cla()
-                settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
-                dialog.dtw = settings.__n83d33623089bb70891c175df()
+                settings.GetUpdateItems().FilterString = MessageText.cla()
+                settings.GetUpdateItems().Fields = MessageText.ckw()
+                dialog.dtw = settings.GetUpdateItems()
                 dialog.dtx = True
                 dialog.sACVt = True
                 dialog.xphEZZ = False

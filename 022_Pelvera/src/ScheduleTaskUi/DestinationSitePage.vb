@@ -168,9 +168,9 @@ Public Class DestinationSitePage
                 Me.browseDialog.s3WBlZ = True
                 ' Both views filter the same ContentTable, so metadata rules and delete rules are
                 ' one table split by row filter.
-                Me.metadataView = New DataView(Me.settings.__n83d33623089bb70891c175df().ContentTable)
+                Me.metadataView = New DataView(Me.settings.GetUpdateItems().ContentTable)
                 Me.metadataView.RowFilter = MessageText.bwv
-                Me.deleteView = New DataView(Me.settings.__n83d33623089bb70891c175df().ContentTable)
+                Me.deleteView = New DataView(Me.settings.GetUpdateItems().ContentTable)
                 Me.deleteView.RowFilter = MessageText.bww
                 Cursor.Current = Cursors.WaitCursor
                 ' Turned off before binding so that only the designer columns, bound through
@@ -525,10 +525,10 @@ Public Class DestinationSitePage
             Me.browseDialog.s3WBlZ = Me.IsDirty
             Me.browseDialog.dyr = Me.UrlTextBox.Tag
             If Me.browseDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
-                If Not Me.settings.__n83d33623089bb70891c175df().ContentTable Is Nothing Then
+                If Not Me.settings.GetUpdateItems().ContentTable Is Nothing Then
                     ' Once the content table holds any rows the address becomes read-only, and
                     ' autocomplete is switched off with it.
-                    Me.UrlTextBox.ReadOnly = (Me.settings.__n83d33623089bb70891c175df().ContentTable.Rows.Count > 0)
+                    Me.UrlTextBox.ReadOnly = (Me.settings.GetUpdateItems().ContentTable.Rows.Count > 0)
                     If Me.UrlTextBox.ReadOnly = True Then
                         Me.UrlTextBox.AutoCompleteMode = AutoCompleteMode.None
                     Else
@@ -578,8 +578,8 @@ Public Class DestinationSitePage
                 End If
                 Me.UpdateTabTitles()
             Else
-                If Not Me.settings.__n83d33623089bb70891c175df().ContentTable Is Nothing Then
-                    Me.UrlTextBox.ReadOnly = (Me.settings.__n83d33623089bb70891c175df().ContentTable.Rows.Count > 0)
+                If Not Me.settings.GetUpdateItems().ContentTable Is Nothing Then
+                    Me.UrlTextBox.ReadOnly = (Me.settings.GetUpdateItems().ContentTable.Rows.Count > 0)
                     If Me.UrlTextBox.ReadOnly = True Then
                         Me.UrlTextBox.AutoCompleteMode = AutoCompleteMode.None
                     Else

@@ -13,6 +13,6 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
 {
     public partial class TaskSettings
     {
-        public Pelvera.Dockit.AllList.Updating.Model.UpdateItemsDataFile __n83d33623089bb70891c175df() => UpdateItems;
+        public Pelvera.Dockit.AllList.Updating.Model.UpdateItemsDataFile GetUpdateItems() => UpdateItems;
     }
 }
