@@ -6,7 +6,7 @@
 '   the page calls (its page list, the save and log-folder switches, the cancel flag and the host's progress window);
 ' - the page types: __neca58f4f5e79f521473f012b, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
 '   FilterableActivityPageView and ActivityPageBrowserView with their banner and footer texts in reach; (project imports)
-'   __nbec8abae0917a0e0aa42811c = IFilterableActivityPageView, TaskReportPage = the built settings report TaskSummaryViewer;
+'   IFilterablePage = IFilterableActivityPageView, TaskReportPage = the built settings report TaskSummaryViewer;
 ' - in the namespace the page imports (__n5cfafea905d0f6f37deb5ea0): the grid callbacks (the built viewer's
 '   AddGridViewRowCallBack, InsertGridViewRowCallBack, ClearGridCallBack, a column add), SheetReader.GenerateConnectionString = 027's
 '   Contracts.ConnectionStringBuilder (an activity log's OLE DB connection string) and SourceType (the content type and

@@ -70,22 +70,22 @@ Partial Public Class ExportTaskPage
         CType(activitySection, IActivityPageView).Description = MessageText.crf()
         activitySection.BannerText = MessageText.crg()
 
-        activityFilter = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
+        activityFilter = CType(CType(activitySection, IFilterablePage).FilterControl, ToolStripComboBox)
         AddHandler activityFilter.SelectedIndexChanged, AddressOf OnActivityFilterChanged
         ' Setting SelectedIndex after AddHandler can call the handler during construction, before
         ' any columns exist.
         activityFilter.SelectedIndex = 0
 
-        activityErrorButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).ErrorControl, ToolStripButton)
+        activityErrorButton = CType(CType(activitySection, IFilterablePage).ErrorControl, ToolStripButton)
         AddHandler activityErrorButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        activityWarningButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).WarningControl, ToolStripButton)
+        activityWarningButton = CType(CType(activitySection, IFilterablePage).WarningControl, ToolStripButton)
         AddHandler activityWarningButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        activitySuccessButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).SuccessControl, ToolStripButton)
+        activitySuccessButton = CType(CType(activitySection, IFilterablePage).SuccessControl, ToolStripButton)
         AddHandler activitySuccessButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        activityIgnoredButton = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).IgnoredControl, ToolStripButton)
+        activityIgnoredButton = CType(CType(activitySection, IFilterablePage).IgnoredControl, ToolStripButton)
         AddHandler activityIgnoredButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
         settingsSection = New __neca58f4f5e79f521473f012b(MessageText.cqt())
@@ -96,40 +96,40 @@ Partial Public Class ExportTaskPage
         CType(sourceSection, IActivityPageView).Description = MessageText.crj()
         sourceSection.BannerText = MessageText.crk()
 
-        sourceFilter = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
+        sourceFilter = CType(CType(sourceSection, IFilterablePage).FilterControl, ToolStripComboBox)
         AddHandler sourceFilter.SelectedIndexChanged, AddressOf OnActivityFilterChanged
         sourceFilter.SelectedIndex = 0
 
-        sourceErrorButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).ErrorControl, ToolStripButton)
+        sourceErrorButton = CType(CType(sourceSection, IFilterablePage).ErrorControl, ToolStripButton)
         AddHandler sourceErrorButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        sourceWarningButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).WarningControl, ToolStripButton)
+        sourceWarningButton = CType(CType(sourceSection, IFilterablePage).WarningControl, ToolStripButton)
         AddHandler sourceWarningButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        sourceIgnoredButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).IgnoredControl, ToolStripButton)
+        sourceIgnoredButton = CType(CType(sourceSection, IFilterablePage).IgnoredControl, ToolStripButton)
         AddHandler sourceIgnoredButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        sourceSuccessButton = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).SuccessControl, ToolStripButton)
+        sourceSuccessButton = CType(CType(sourceSection, IFilterablePage).SuccessControl, ToolStripButton)
         AddHandler sourceSuccessButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
         metadataSection = New FilterableGridSection(MessageText.cji())
         CType(metadataSection, IActivityPageView).Description = MessageText.crl()
         metadataSection.BannerText = MessageText.crm()
 
-        metadataFilter = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
+        metadataFilter = CType(CType(metadataSection, IFilterablePage).FilterControl, ToolStripComboBox)
         AddHandler metadataFilter.SelectedIndexChanged, AddressOf OnMetadataFilterChanged
         metadataFilter.SelectedIndex = 0
 
-        metadataErrorButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).ErrorControl, ToolStripButton)
+        metadataErrorButton = CType(CType(metadataSection, IFilterablePage).ErrorControl, ToolStripButton)
         AddHandler metadataErrorButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        metadataWarningButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).WarningControl, ToolStripButton)
+        metadataWarningButton = CType(CType(metadataSection, IFilterablePage).WarningControl, ToolStripButton)
         AddHandler metadataWarningButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        metadataIgnoredButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).IgnoredControl, ToolStripButton)
+        metadataIgnoredButton = CType(CType(metadataSection, IFilterablePage).IgnoredControl, ToolStripButton)
         AddHandler metadataIgnoredButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
-        metadataSuccessButton = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).SuccessControl, ToolStripButton)
+        metadataSuccessButton = CType(CType(metadataSection, IFilterablePage).SuccessControl, ToolStripButton)
         AddHandler metadataSuccessButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
         reportSection = New WebSection(MessageText.cae())
