@@ -3,7 +3,7 @@
 ' - WizardViews.BackgroundTaskRunner / TaskEventArgs: 027's WizardViews.BackgroundTask (017's ProcessStatusUpdater) and its
 '   ProgressEventArgs, with the start event under the name the page handles;
 ' - __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94: 027's ConnectionTypes.ClientConnection (032's
-'   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
+'   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.ConnectedSiteInfo
 '   (027's ConnectionTypes.SiteItemInfo: its URL, Dispose) with the object found at a URL and the server's version;
 '   a site that can't be opened is __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4;
 ' - ListUpdaterEngine.__nc9da59e6f92725ceed51187c: whether a site opens through a connection;
@@ -20,7 +20,7 @@ Imports System.Net
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
-Imports RemoteSite = __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
+Imports RemoteSite = __n9571a7e38acef1757c493517.ConnectedSiteInfo
 Imports RemoteListItem = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
 Imports UpdatingTaskSettings = Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
 
@@ -84,7 +84,7 @@ End Namespace
 Namespace __n9571a7e38acef1757c493517
 
     ''' <summary>A connected web (027's SiteItemInfo): the objects at its URLs and its server's version.</summary>
-    Public Class __na657a6fa8c5435c9bef2a193
+    Public Class ConnectedSiteInfo
         Inherits ConnectionTypes.SiteItemInfo
 
         Private ReadOnly _web As SPWeb

@@ -9,8 +9,8 @@ Public Class DestinationSitePage
 #Region " Variable Declaration "
 
     Dim settings As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
-    Dim remoteSite As __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
-    Dim loadedSite As __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
+    Dim remoteSite As __n9571a7e38acef1757c493517.ConnectedSiteInfo
+    Dim loadedSite As __n9571a7e38acef1757c493517.ConnectedSiteInfo
     Dim siteUrl As String
     Dim targetList As __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
     Dim browseDialog As New c.BrowseDialog
@@ -82,7 +82,7 @@ Public Class DestinationSitePage
         End Get
     End Property
 
-    Public ReadOnly Property SiteClient() As __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
+    Public ReadOnly Property SiteClient() As __n9571a7e38acef1757c493517.ConnectedSiteInfo
         Get
             Return Me.remoteSite
         End Get

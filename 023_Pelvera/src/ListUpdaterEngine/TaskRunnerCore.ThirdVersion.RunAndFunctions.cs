@@ -155,7 +155,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 processor, SharePointEnvironment environment)
         {
-            __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 site = null;
+            __n9571a7e38acef1757c493517.ConnectedSiteInfo site = null;
             __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listObject = null;
             string errorMessage = ""; 
             try

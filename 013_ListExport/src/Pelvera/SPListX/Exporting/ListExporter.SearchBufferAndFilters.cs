@@ -877,7 +877,7 @@ namespace Pelvera.SPListX.Exporting
                                                 ppyWz = null;
                                             }
 
-                                            ppyWz = (__n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193)remoteObject;
+                                            ppyWz = (__n9571a7e38acef1757c493517.ConnectedSiteInfo)remoteObject;
                                         }
                                         else
                                         {

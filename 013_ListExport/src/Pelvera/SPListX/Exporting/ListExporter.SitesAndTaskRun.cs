@@ -29,7 +29,7 @@ namespace Pelvera.SPListX.Exporting
         /// cancellation or the evaluation limit, and None otherwise. An exception on one site is
         /// logged and the loop continues with the next site.
         /// </summary>
-        private ListExporter.ProcessState ProcessSites(__n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
+        private ListExporter.ProcessState ProcessSites(__n9571a7e38acef1757c493517.ConnectedSiteInfo sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
         {
             string sitePath = string.Empty;
             try
