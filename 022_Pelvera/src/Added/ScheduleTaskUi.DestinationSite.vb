@@ -2,7 +2,7 @@
 ' first commit holds, written from its calls or joined to the built classes that do the same under other names:
 ' - WizardViews.BackgroundTaskRunner / TaskEventArgs: 027's WizardViews.BackgroundTask (017's ProcessStatusUpdater) and its
 '   ProgressEventArgs, with the start event under the name the page handles;
-' - __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94: 027's ConnectionTypes.ClientConnection (032's
+' - __n8831e52a606fea458d2c00e5.WebConnection: 027's ConnectionTypes.ClientConnection (032's
 '   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.ConnectedSiteInfo
 '   (027's ConnectionTypes.SiteItemInfo: its URL, Dispose) with the object found at a URL and the server's version;
 '   a site that can't be opened is __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4;
@@ -54,7 +54,7 @@ End Namespace
 Namespace __n8831e52a606fea458d2c00e5
 
     ''' <summary>The site connection (027's ClientConnection) handing out the connected web as the page holds it.</summary>
-    Public Class __n5c33da6c697bf53fb91bfc94
+    Public Class WebConnection
         Inherits ConnectionTypes.ClientConnection
 
         Public Sub New(ByVal credentials As ICredentials, ByVal requestParity As String, ByVal provider As StsProvider, ByVal parentWindow As System.Windows.Forms.Form)

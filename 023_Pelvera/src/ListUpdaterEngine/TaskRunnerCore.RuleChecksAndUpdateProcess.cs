@@ -692,7 +692,7 @@ namespace ListUpdaterEngine
                             TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
                             eaBt();
 
-                            gm = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
+                            gm = new __n8831e52a606fea458d2c00e5.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
                             gm.__nbe77dc7caabf86a53b982f21(gn.DestinationSite.UseCsomApi);
                             gr = wcqjtZ(gk, gm, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb

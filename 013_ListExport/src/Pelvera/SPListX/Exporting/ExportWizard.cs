@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 //// Getting the service from server
-                sapWrapper = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(serverName, GetPassword(), allScopes.SourceSite.Provider, connectionOptions);
+                sapWrapper = new __n8831e52a606fea458d2c00e5.WebConnection(serverName, GetPassword(), allScopes.SourceSite.Provider, connectionOptions);
                 string siteError = string.Empty;
                 siteConnection = sapWrapper.ConnectToWeb(siteUrl, ref siteError);
 
