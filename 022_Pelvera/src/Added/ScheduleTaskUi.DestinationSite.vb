@@ -5,7 +5,7 @@
 ' - __n8831e52a606fea458d2c00e5.WebConnection: 027's ConnectionTypes.ClientConnection (032's
 '   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.ConnectedSiteInfo
 '   (027's ConnectionTypes.SiteItemInfo: its URL, Dispose) with the object found at a URL and the server's version;
-'   a site that can't be opened is __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4;
+'   a site that can't be opened is __n9571a7e38acef1757c493517.SiteOpenException;
 ' - ListUpdaterEngine.__nc9da59e6f92725ceed51187c: whether a site opens through a connection;
 ' - ExportTaskViews.TaskWizardState: the export-task wizard's navigator holding the task, site and lists its pages
 '   share (the wizard whose views it orders stands in no file: MustInherit);
@@ -72,9 +72,9 @@ Namespace __n8831e52a606fea458d2c00e5
             Try
                 web = Connect(url, fileUrl)
             Catch ex As Exception
-                Throw New __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4(ex.Message, ex)
+                Throw New __n9571a7e38acef1757c493517.SiteOpenException(ex.Message, ex)
             End Try
-            If web Is Nothing Then Throw New __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4(url, Nothing)
+            If web Is Nothing Then Throw New __n9571a7e38acef1757c493517.SiteOpenException(url, Nothing)
             Return New RemoteSite(web, Me)
         End Function
     End Class
@@ -157,7 +157,7 @@ Namespace __n9571a7e38acef1757c493517
     End Class
 
     ''' <summary>A site that can't be opened: the cause is the inner exception (a SOAP fault, a web error…).</summary>
-    Public Class __nfd0fc1dbe09b77a9de7690e4
+    Public Class SiteOpenException
         Inherits Exception
 
         Public Sub New(ByVal message As String, ByVal innerException As Exception)

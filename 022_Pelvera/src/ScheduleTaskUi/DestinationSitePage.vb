@@ -409,7 +409,7 @@ Public Class DestinationSitePage
 
             End If
 
-        Catch ex As __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4
+        Catch ex As __n9571a7e38acef1757c493517.SiteOpenException
             If ex.InnerException IsNot Nothing Then
                 ' A SOAP fault reports its detail text; other wrapped errors report the inner
                 ' message.
