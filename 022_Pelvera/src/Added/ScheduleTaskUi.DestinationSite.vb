@@ -62,7 +62,7 @@ Namespace __n8831e52a606fea458d2c00e5
         End Sub
 
         ''' <summary>Whether the site is read through the client object model (the task's UseCsomApi).</summary>
-        Public Sub __nbe77dc7caabf86a53b982f21(ByVal useCsomApi As Boolean)
+        Public Sub UseClientObjectModel(ByVal useCsomApi As Boolean)
             Me.UseCsomApi = useCsomApi
         End Sub
 

@@ -375,7 +375,7 @@ Public Class DestinationSitePage
                 End If
 
                 connection = New __n8831e52a606fea458d2c00e5.WebConnection(Me.credentials, ExportTaskViews.ap.acp, Me.settings.DestinationSite.Provider, Nothing)
-                connection.__nbe77dc7caabf86a53b982f21(Me.settings.DestinationSite.UseCsomApi)
+                connection.UseClientObjectModel(Me.settings.DestinationSite.UseCsomApi)
                 Me.remoteSite = connection.ConnectToWeb(siteUrl, "")
                 ' The URL reported by the server replaces the stored URL. ConnectToSite also puts
                 ' this value in the Tag as the connected marker.

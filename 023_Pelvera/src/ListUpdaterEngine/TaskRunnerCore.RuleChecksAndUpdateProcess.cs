@@ -693,7 +693,7 @@ namespace ListUpdaterEngine
                             eaBt();
 
                             gm = new __n8831e52a606fea458d2c00e5.WebConnection(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
-                            gm.__nbe77dc7caabf86a53b982f21(gn.DestinationSite.UseCsomApi);
+                            gm.UseClientObjectModel(gn.DestinationSite.UseCsomApi);
                             gr = wcqjtZ(gk, gm, ref message);
                             // A result of 1 from this call is treated here as unusable. LDJZb
                             // picks a different field name when it is 1, so the same value changes

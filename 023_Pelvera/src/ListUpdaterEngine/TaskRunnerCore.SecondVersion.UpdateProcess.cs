@@ -465,7 +465,7 @@ namespace ListUpdaterEngine
                                     cq
                                     , cr(), IpjYiZ 
                                     , gl.DestinationSite.Provider, null);
-                                    gk.__nbe77dc7caabf86a53b982f21(gl.DestinationSite.UseCsomApi);
+                                    gk.UseClientObjectModel(gl.DestinationSite.UseCsomApi);
                                     
                                     // wcqjtZ opens the site for the path. On failure it returns
                                     // null and may put a reason into siteError.
