@@ -26,18 +26,18 @@ Imports UpdatingTaskSettings = Pelvera.DocKIT.AllList.Updating.Model.TaskSetting
 
 Namespace WizardViews
 
-    ''' <summary>027's BackgroundTask: the named process runs in the handler of __n4d67b17de1577b660ee133bb.</summary>
+    ''' <summary>027's BackgroundTask: the named process runs in the handler of WorkStarted.</summary>
     Public Class BackgroundTaskRunner
         Inherits BackgroundTask
 
-        Public Event __n4d67b17de1577b660ee133bb(ByVal sender As Object, ByVal e As TaskEventArgs)
+        Public Event WorkStarted(ByVal sender As Object, ByVal e As TaskEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
         End Sub
 
         Private Sub OnUpdateStatus(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles MyBase.UpdateStatus
-            RaiseEvent __n4d67b17de1577b660ee133bb(sender, New TaskEventArgs(e.ProcessName, e.ProcessStartInfo))
+            RaiseEvent WorkStarted(sender, New TaskEventArgs(e.ProcessName, e.ProcessStartInfo))
         End Sub
     End Class
 

@@ -355,7 +355,7 @@ Public Class DestinationSitePage
 #End Region
 
 #Region "Method - Target Connection Setup - Preparation"
-    Private Sub TaskRunner_Work(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.__n4d67b17de1577b660ee133bb
+    Private Sub TaskRunner_Work(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.WorkStarted
 
         Dim taskName As String
 
