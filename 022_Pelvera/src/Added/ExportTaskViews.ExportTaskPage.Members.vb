@@ -7,7 +7,7 @@
 ' - the page types: __neca58f4f5e79f521473f012b, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
 '   FilterableActivityPageView and ActivityPageBrowserView with their banner and footer texts in reach; (project imports)
 '   IFilterablePage = IFilterableActivityPageView, TaskReportPage = the built settings report TaskSummaryViewer;
-' - in the namespace the page imports (__n5cfafea905d0f6f37deb5ea0): the grid callbacks (the built viewer's
+' - in the namespace the page imports (ResultGridSupport): the grid callbacks (the built viewer's
 '   AddGridViewRowCallBack, InsertGridViewRowCallBack, ClearGridCallBack, a column add), SheetReader.GenerateConnectionString = 027's
 '   Contracts.ConnectionStringBuilder (an activity log's OLE DB connection string) and SourceType (the content type and
 '   column kinds of the library settings: 0 reused, 2 partly reused, as the built viewer reads them);
@@ -193,7 +193,7 @@ Namespace ExportTaskViews
 
 End Namespace
 
-Namespace __n5cfafea905d0f6f37deb5ea0
+Namespace ResultGridSupport
 
     Friend Delegate Function AddRowDelegate(ByVal row As DataGridViewRow) As Integer
     Friend Delegate Sub at(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)

@@ -1,4 +1,4 @@
-Imports __n5cfafea905d0f6f37deb5ea0
+Imports ResultGridSupport
 Imports App.MetadataPages
 Imports AppHost
 Imports Formatting
