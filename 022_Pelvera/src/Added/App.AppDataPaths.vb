@@ -9,7 +9,7 @@ Namespace App
         Private Sub New()
         End Sub
 
-        Friend Shared Function __n6dbb310a0f34c2517729254c(ByVal name As String) As Boolean
+        Friend Shared Function CanBeFileName(ByVal name As String) As Boolean
             Return Pelvera.DMS.TaskManager.IsValidFileName(name)
         End Function
 

@@ -45,7 +45,7 @@ Namespace AppHost
     Partial Public NotInheritable Class AccountSettingsStore
 
         ''' <summary>True when the name can be a task's (folder) name.</summary>
-        Public Shared Function __n6dbb310a0f34c2517729254c(ByVal taskName As String) As Boolean
+        Public Shared Function CanBeFileName(ByVal taskName As String) As Boolean
             Return TaskManagerBase.IsValidFileName(taskName)
         End Function
 

@@ -135,7 +135,7 @@ Namespace ExportWizard
                     MessageBox.Show(Strings2.ftc(), msgCaption, _
                     MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Return False
-                ElseIf Not AppHost.AccountSettingsStore.__n6dbb310a0f34c2517729254c(Me.TaskNameTextBox.Text.Trim) Then
+                ElseIf Not AppHost.AccountSettingsStore.CanBeFileName(Me.TaskNameTextBox.Text.Trim) Then
                     MessageBox.Show(Me, String.Format(Strings2.eio(), Strings2.ftd()), msgCaption, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Me.TaskNameTextBox.Select()

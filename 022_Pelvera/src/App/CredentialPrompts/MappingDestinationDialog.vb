@@ -104,7 +104,7 @@ Public Class MappingDestinationDialog
             MessageBox.Show(FormulaStrings.dod(), FormulaStrings.doa(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         ElseIf name.Contains(FormulaStrings.cag()) Then
             MessageBox.Show(FormulaStrings.doe(), FormulaStrings.doa(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        ElseIf Not AppDataPaths.__n6dbb310a0f34c2517729254c(name) Then
+        ElseIf Not AppDataPaths.CanBeFileName(name) Then
             MessageBox.Show(Me, String.Format(FormulaStrings.cal(), FormulaStrings.dof()), FormulaStrings.doa(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Else
             'ask before overwriting an existing mapping profile

@@ -217,7 +217,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // finally blocks still run.
                                                 versionKey = wJ3qdZ(file, version.__n75d6f53eed260574c386292f().ToString());
 
-                                                if (__na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6.__n6dbb310a0f34c2517729254c(versionKey))
+                                                if (__na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6.CanBeFileName(versionKey))
                                                 {
                                                     // Stops the loop as soon as bqj is false, leaving
                                                     // the versions not yet processed unexported.

@@ -612,7 +612,7 @@ namespace Pelvera.SPListX.Exporting
                                         // the method returns, so no later version and no latest
                                         // version is exported. Both finally blocks still run and
                                         // report the item.
-                                        if (PathValidator.__n6dbb310a0f34c2517729254c(versionFolderName))
+                                        if (PathValidator.CanBeFileName(versionFolderName))
                                         {
                                             if (!this.azy)
                                             {
@@ -840,7 +840,7 @@ namespace Pelvera.SPListX.Exporting
                                         this.totalSize = this.totalSize + this.gr;
                                         // When this name fails validation, no file is written for
                                         // the latest version.
-                                        if (PathValidator.__n6dbb310a0f34c2517729254c(versionFolderName))
+                                        if (PathValidator.CanBeFileName(versionFolderName))
                                         {
                                             latestVersionFolder = Path.Combine(p_itemExportPath, versionFolderName);
                                             jw(t_ItemSPListX, latestVersionFolder, exportedFileName, p_itemObject);
