@@ -247,7 +247,7 @@ Namespace c
         Inherits System.Windows.Forms.Form
 
         Public ReadOnly SiteTree As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
-        Public ReadOnly dwz As New ListView With {.Dock = DockStyle.Fill, .View = View.List}
+        Public ReadOnly FieldList As New ListView With {.Dock = DockStyle.Fill, .View = View.List}
         Public ReadOnly dxz As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
         Public ReadOnly dxe As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
 
@@ -263,7 +263,7 @@ Namespace c
         Public Sub New()
             Dim split As New SplitContainer With {.Dock = DockStyle.Fill}
             split.Panel1.Controls.Add(SiteTree)
-            split.Panel2.Controls.Add(dwz)
+            split.Panel2.Controls.Add(FieldList)
             AddHandler SiteTree.AfterSelect, AddressOf TIggeZ_AfterSelect
             dxe.TabPages.Add(New TabPage(MessageText.bvy))
             dxe.TabPages.Add(New TabPage(MessageText.bwa))
@@ -302,12 +302,12 @@ Namespace c
         End Sub
 
         Private Sub TIggeZ_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
-            dwz.Items.Clear()
+            FieldList.Items.Clear()
             If e.Node.Parent Is Nothing OrElse dyp Is Nothing Then Return
             Dim list As SPList = dyp.SiteWeb.GetList(CStr(e.Node.Tag))
             If list Is Nothing Then Return
             For Each field As SPField In list.Fields
-                If Not field.Hidden Then dwz.Items.Add(field.Title)
+                If Not field.Hidden Then FieldList.Items.Add(field.Title)
             Next
         End Sub
 

@@ -308,7 +308,7 @@ Public Class DestinationSitePage
             End If
             Me.Refresh()
             Me.browseDialog.SiteTree.Nodes.Clear()
-            Me.browseDialog.dwz.Items.Clear()
+            Me.browseDialog.FieldList.Items.Clear()
             Me.browseDialog.dxz.Text = MessageText.bwe
             ' This reads connectError and remoteSite right after StartTask, so it relies on the
             ' work having finished by the time StartTask returns.
@@ -608,7 +608,7 @@ Public Class DestinationSitePage
                 Me.NormalizeUrl(urlEdit)
                 '
                 Me.browseDialog.SiteTree.Nodes.Clear()
-                Me.browseDialog.dwz.Items.Clear()
+                Me.browseDialog.FieldList.Items.Clear()
                 Me.browseDialog.dxz.Text = MessageText.bwe
             End If
         Catch ex As Exception
