@@ -248,7 +248,7 @@ Namespace c
 
         Public ReadOnly SiteTree As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
         Public ReadOnly FieldList As New ListView With {.Dock = DockStyle.Fill, .View = View.List}
-        Public ReadOnly dxz As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
+        Public ReadOnly SiteLabel As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
         Public ReadOnly dxe As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
 
         Public dyr As String = String.Empty
@@ -271,7 +271,7 @@ Namespace c
             Dim cancelButton As New Button With {.Text = NameOf(DialogResult.Cancel), .DialogResult = DialogResult.Cancel}
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 32, .FlowDirection = FlowDirection.RightToLeft}
             buttons.Controls.AddRange(New Control() {cancelButton, okButton})
-            Controls.AddRange(New Control() {split, dxe, dxz, buttons})
+            Controls.AddRange(New Control() {split, dxe, SiteLabel, buttons})
             AcceptButton = okButton
             CancelButton = cancelButton
             Size = New Drawing.Size(560, 420)
@@ -291,7 +291,7 @@ Namespace c
                 Next
                 root.Expand()
             End If
-            dxz.Text = If(dyp Is Nothing, String.Empty, dyp.SiteWeb.Url)
+            SiteLabel.Text = If(dyp Is Nothing, String.Empty, dyp.SiteWeb.Url)
             ' The object the page found at its address is chosen again.
             If dyv = RemoteObjectType.List AndAlso TypeOf SPBD7 Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
                 Dim listUrl As String = dyp.ListUrl(DirectCast(SPBD7, RemoteListItem).List)

@@ -309,7 +309,7 @@ Public Class DestinationSitePage
             Me.Refresh()
             Me.browseDialog.SiteTree.Nodes.Clear()
             Me.browseDialog.FieldList.Items.Clear()
-            Me.browseDialog.dxz.Text = MessageText.bwe
+            Me.browseDialog.SiteLabel.Text = MessageText.bwe
             ' This reads connectError and remoteSite right after StartTask, so it relies on the
             ' work having finished by the time StartTask returns.
             If Me.connectError = String.Empty Then
@@ -609,7 +609,7 @@ Public Class DestinationSitePage
                 '
                 Me.browseDialog.SiteTree.Nodes.Clear()
                 Me.browseDialog.FieldList.Items.Clear()
-                Me.browseDialog.dxz.Text = MessageText.bwe
+                Me.browseDialog.SiteLabel.Text = MessageText.bwe
             End If
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bvq, MessageText.bwf, ex.Message)
