@@ -249,7 +249,7 @@ Namespace c
         Public ReadOnly SiteTree As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
         Public ReadOnly FieldList As New ListView With {.Dock = DockStyle.Fill, .View = View.List}
         Public ReadOnly SiteLabel As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
-        Public ReadOnly dxe As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
+        Public ReadOnly PageTabs As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
 
         Public dyr As String = String.Empty
         Public dyt As Boolean
@@ -265,13 +265,13 @@ Namespace c
             split.Panel1.Controls.Add(SiteTree)
             split.Panel2.Controls.Add(FieldList)
             AddHandler SiteTree.AfterSelect, AddressOf TIggeZ_AfterSelect
-            dxe.TabPages.Add(New TabPage(MessageText.bvy))
-            dxe.TabPages.Add(New TabPage(MessageText.bwa))
+            PageTabs.TabPages.Add(New TabPage(MessageText.bvy))
+            PageTabs.TabPages.Add(New TabPage(MessageText.bwa))
             Dim okButton As New Button With {.Text = NameOf(DialogResult.OK), .DialogResult = DialogResult.OK}
             Dim cancelButton As New Button With {.Text = NameOf(DialogResult.Cancel), .DialogResult = DialogResult.Cancel}
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 32, .FlowDirection = FlowDirection.RightToLeft}
             buttons.Controls.AddRange(New Control() {cancelButton, okButton})
-            Controls.AddRange(New Control() {split, dxe, SiteLabel, buttons})
+            Controls.AddRange(New Control() {split, PageTabs, SiteLabel, buttons})
             AcceptButton = okButton
             CancelButton = cancelButton
             Size = New Drawing.Size(560, 420)
@@ -280,7 +280,7 @@ Namespace c
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
-            dxe.SelectedIndex = If(dyt, 0, 1)
+            PageTabs.SelectedIndex = If(dyt, 0, 1)
             If s3WBlZ Then SiteTree.Nodes.Clear()
             If SiteTree.Nodes.Count = 0 AndAlso dyp IsNot Nothing Then
                 Dim root As TreeNode = SiteTree.Nodes.Add(dyp.SiteWeb.Url)

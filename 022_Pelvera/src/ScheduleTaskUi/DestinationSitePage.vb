@@ -571,7 +571,7 @@ Public Class DestinationSitePage
                 End If
                 ' The page switches to the tab matching the one selected in the dialog, which is
                 ' identified by its title.
-                If Me.browseDialog.dxe.SelectedTab.Text = MessageText.bvy Then
+                If Me.browseDialog.PageTabs.SelectedTab.Text = MessageText.bvy Then
                     Me.ContentTabs.SelectedTab = Me.MetadataTab
                 Else
                     Me.ContentTabs.SelectedTab = Me.DeleteRulesTab
