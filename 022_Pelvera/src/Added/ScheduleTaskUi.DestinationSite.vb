@@ -241,7 +241,7 @@ Namespace c
     ''' <summary>
     ''' The destination page's site browser: the connected web (dyp) and its lists in a tree, the chosen list's fields
     ''' beside it, the tab of the page to return to (dyt: the metadata tab). OK sets the task's target library to the
-    ''' chosen list (or the web) and marks the site as connected (dyr).
+    ''' chosen list (or the web) and marks the site as connected (ConnectedUrl).
     ''' </summary>
     Public Class BrowseDialog
         Inherits System.Windows.Forms.Form
@@ -251,7 +251,7 @@ Namespace c
         Public ReadOnly SiteLabel As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
         Public ReadOnly PageTabs As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
 
-        Public dyr As String = String.Empty
+        Public ConnectedUrl As String = String.Empty
         Public dyt As Boolean
         Public dyv As RemoteObjectType
         Public SPBD7 As Object
@@ -317,7 +317,7 @@ Namespace c
                     e.Cancel = True
                 Else
                     TaskSettings.DestinationSite.TargetLibraryUrl = CStr(SiteTree.SelectedNode.Tag)
-                    dyr = dyp.__n35486bd99d56c30be7b46863()
+                    ConnectedUrl = dyp.__n35486bd99d56c30be7b46863()
                 End If
             End If
             MyBase.OnFormClosing(e)

@@ -483,12 +483,12 @@ Public Class DestinationSitePage
             ' after browsing, and an earlier connection and selection exist, the Tag is restored.
             ' ConnectToSite then returns at once instead of reconnecting.
             If String.Equals(url, Me.settings.DestinationSite.DestinationUrl, StringComparison.InvariantCultureIgnoreCase) Then
-                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.dyr)) Then
+                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl)) Then
                     Me.UrlTextBox.Tag = Me.siteUrl
                 End If
             ElseIf String.Equals(url, libraryUrlBuffer.ToString, StringComparison.InvariantCultureIgnoreCase) Then
                 If Not String.IsNullOrEmpty(Me.siteUrl) Then
-                    If Not String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+                    If Not String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
                         Me.UrlTextBox.Tag = Me.siteUrl
                     End If
                 End If
@@ -523,7 +523,7 @@ Public Class DestinationSitePage
             Me.browseDialog.dyp = Me.remoteSite
             Me.browseDialog.dyq = Me.credentials
             Me.browseDialog.s3WBlZ = Me.IsDirty
-            Me.browseDialog.dyr = Me.UrlTextBox.Tag
+            Me.browseDialog.ConnectedUrl = Me.UrlTextBox.Tag
             If Me.browseDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
                 If Not Me.settings.GetUpdateItems().ContentTable Is Nothing Then
                     ' Once the content table holds any rows the address becomes read-only, and
@@ -535,7 +535,7 @@ Public Class DestinationSitePage
                         Me.UrlTextBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
                     End If
                 End If
-                Me.UrlTextBox.Tag = Me.browseDialog.dyr
+                Me.UrlTextBox.Tag = Me.browseDialog.ConnectedUrl
                 Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
                 ' The buffer is emptied on every OK and refilled only when the box is rewritten
                 ' with the library URL. It therefore holds either the last URL written here or
@@ -668,7 +668,7 @@ Public Class DestinationSitePage
         ' Clearing the Tag and the dialog selection makes the next action reconnect. Setting
         ' credentialsChanged True lets it connect without a prompt.
         Me.UrlTextBox.Tag = ""
-        Me.browseDialog.dyr = String.Empty
+        Me.browseDialog.ConnectedUrl = String.Empty
         Me.settings.DestinationSite.SaveCredential = False
         Me.settings.DestinationSite.UserContextType = 0
         Me.settings.DestinationSite.UserContextName = String.Empty
@@ -686,7 +686,7 @@ Public Class DestinationSitePage
         If accepted = True Then
             ' Only accepted credentials drop the current connection; cancelling keeps it.
             Me.UrlTextBox.Tag = ""
-            Me.browseDialog.dyr = String.Empty
+            Me.browseDialog.ConnectedUrl = String.Empty
             If Me.settings.DestinationSite.UserContextType = 0 Then
                 Me.CredentialsButton.Text = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
             Else
@@ -811,7 +811,7 @@ Public Class DestinationSitePage
     Private Sub AddButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
         ' Rules need a live connection and a selection in the browse dialog. If either is missing,
         ' the page connects first and opens the editor only on success.
-        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
             If Me.ConnectToSite() = True Then
                 ShowRuleEditor(MessageText.bvp)
             End If
@@ -820,7 +820,7 @@ Public Class DestinationSitePage
         End If
     End Sub
     Private Sub EditButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditButton.Click
-        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
             If Me.ConnectToSite() = True Then
                 ShowMetadataDetails()
             End If
@@ -830,7 +830,7 @@ Public Class DestinationSitePage
     End Sub
 
     Private Sub RemoveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveButton.Click
-        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.dyr) Then
+        If Not Me.isConnected Or String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl) Then
             If Me.ConnectToSite() = True Then
                 ShowRuleEditor(MessageText.bvo)
             End If
@@ -850,7 +850,7 @@ Public Class DestinationSitePage
             Me.NormalizeUrl(url)
             Me.UrlTextBox.Text = url
             If String.Equals(url, Me.settings.DestinationSite.DestinationUrl, StringComparison.InvariantCultureIgnoreCase) Then
-                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.dyr)) Then
+                If (Not String.IsNullOrEmpty(Me.siteUrl)) AndAlso (Not String.IsNullOrEmpty(Me.browseDialog.ConnectedUrl)) Then
                     Me.UrlTextBox.Tag = Me.siteUrl
                 End If
             End If
