@@ -240,7 +240,7 @@ Namespace c
 
     ''' <summary>
     ''' The destination page's site browser: the connected web (dyp) and its lists in a tree, the chosen list's fields
-    ''' beside it, the tab of the page to return to (dyt: the metadata tab). OK sets the task's target library to the
+    ''' beside it, the tab of the page to return to (ShowMetadataTab: the metadata tab). OK sets the task's target library to the
     ''' chosen list (or the web) and marks the site as connected (ConnectedUrl).
     ''' </summary>
     Public Class BrowseDialog
@@ -252,7 +252,7 @@ Namespace c
         Public ReadOnly PageTabs As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
 
         Public ConnectedUrl As String = String.Empty
-        Public dyt As Boolean
+        Public ShowMetadataTab As Boolean
         Public dyv As RemoteObjectType
         Public SPBD7 As Object
         Public TaskSettings As UpdatingTaskSettings
@@ -280,7 +280,7 @@ Namespace c
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
-            PageTabs.SelectedIndex = If(dyt, 0, 1)
+            PageTabs.SelectedIndex = If(ShowMetadataTab, 0, 1)
             If s3WBlZ Then SiteTree.Nodes.Clear()
             If SiteTree.Nodes.Count = 0 AndAlso dyp IsNot Nothing Then
                 Dim root As TreeNode = SiteTree.Nodes.Add(dyp.SiteWeb.Url)

@@ -497,13 +497,13 @@ Public Class DestinationSitePage
                 If Not (Me.UrlTextBox.Tag = "") Then
                     StartTask(Nothing, MessageText.bvn)
                 End If
-                ' This button sets dyt True; ConnectButton sets it False before opening the same
+                ' This button sets ShowMetadataTab True; ConnectButton sets it False before opening the same
                 ' dialog.
-                Me.browseDialog.dyt = True
+                Me.browseDialog.ShowMetadataTab = True
                 ShowBrowseDialog()
             End If
         Else
-            Me.browseDialog.dyt = True
+            Me.browseDialog.ShowMetadataTab = True
             ShowBrowseDialog()
         End If
 
@@ -858,12 +858,12 @@ Public Class DestinationSitePage
                 If Not (Me.UrlTextBox.Tag = "") Then
                     StartTask(Nothing, MessageText.bvn)
                 End If
-                Me.browseDialog.dyt = False
+                Me.browseDialog.ShowMetadataTab = False
                 Me.ShowBrowseDialog()
             End If
         Else
 
-            Me.browseDialog.dyt = False
+            Me.browseDialog.ShowMetadataTab = False
             ShowBrowseDialog()
         End If
 
