@@ -253,7 +253,7 @@ Namespace c
 
         Public ConnectedUrl As String = String.Empty
         Public ShowMetadataTab As Boolean
-        Public dyv As RemoteObjectType
+        Public FoundObjectType As RemoteObjectType
         Public SPBD7 As Object
         Public TaskSettings As UpdatingTaskSettings
         Public dyp As RemoteSite
@@ -293,7 +293,7 @@ Namespace c
             End If
             SiteLabel.Text = If(dyp Is Nothing, String.Empty, dyp.SiteWeb.Url)
             ' The object the page found at its address is chosen again.
-            If dyv = RemoteObjectType.List AndAlso TypeOf SPBD7 Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
+            If FoundObjectType = RemoteObjectType.List AndAlso TypeOf SPBD7 Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
                 Dim listUrl As String = dyp.ListUrl(DirectCast(SPBD7, RemoteListItem).List)
                 For Each node As TreeNode In SiteTree.Nodes(0).Nodes
                     If String.Equals(CStr(node.Tag), listUrl, StringComparison.OrdinalIgnoreCase) Then SiteTree.SelectedNode = node

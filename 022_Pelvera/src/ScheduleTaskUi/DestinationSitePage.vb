@@ -389,7 +389,7 @@ Public Class DestinationSitePage
                     Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
                 End If
                 If Not Me.browseDialog Is Nothing Then
-                    Me.browseDialog.dyv = Me.objectType
+                    Me.browseDialog.FoundObjectType = Me.objectType
                     Me.browseDialog.SPBD7 = Me.remoteObject
                 End If
                 ' selectedList changes only when the resolved object is a list.
@@ -454,7 +454,7 @@ Public Class DestinationSitePage
                 Me.remoteObject = Me.remoteSite.__n86160922911807d518cf89cb(Me.settings.DestinationSite.TargetLibraryUrl, Me.objectType)
             End If
             If Not Me.browseDialog Is Nothing Then
-                Me.browseDialog.dyv = Me.objectType
+                Me.browseDialog.FoundObjectType = Me.objectType
                 Me.browseDialog.SPBD7 = Me.remoteObject
             End If
             If Me.objectType = RemoteObjectType.List Then
@@ -560,7 +560,7 @@ Public Class DestinationSitePage
                     End If
                 End If
 
-                Me.browseDialog.dyv = Me.objectType
+                Me.browseDialog.FoundObjectType = Me.objectType
                 Me.browseDialog.SPBD7 = Me.remoteObject
                 'Opting for authority selected in target
                 Me.credentials = Me.browseDialog.dyq
