@@ -254,7 +254,7 @@ Namespace c
         Public ConnectedUrl As String = String.Empty
         Public ShowMetadataTab As Boolean
         Public FoundObjectType As RemoteObjectType
-        Public SPBD7 As Object
+        Public FoundObject As Object
         Public TaskSettings As UpdatingTaskSettings
         Public dyp As RemoteSite
         Public dyq As ICredentials
@@ -293,8 +293,8 @@ Namespace c
             End If
             SiteLabel.Text = If(dyp Is Nothing, String.Empty, dyp.SiteWeb.Url)
             ' The object the page found at its address is chosen again.
-            If FoundObjectType = RemoteObjectType.List AndAlso TypeOf SPBD7 Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
-                Dim listUrl As String = dyp.ListUrl(DirectCast(SPBD7, RemoteListItem).List)
+            If FoundObjectType = RemoteObjectType.List AndAlso TypeOf FoundObject Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
+                Dim listUrl As String = dyp.ListUrl(DirectCast(FoundObject, RemoteListItem).List)
                 For Each node As TreeNode In SiteTree.Nodes(0).Nodes
                     If String.Equals(CStr(node.Tag), listUrl, StringComparison.OrdinalIgnoreCase) Then SiteTree.SelectedNode = node
                 Next

@@ -390,7 +390,7 @@ Public Class DestinationSitePage
                 End If
                 If Not Me.browseDialog Is Nothing Then
                     Me.browseDialog.FoundObjectType = Me.objectType
-                    Me.browseDialog.SPBD7 = Me.remoteObject
+                    Me.browseDialog.FoundObject = Me.remoteObject
                 End If
                 ' selectedList changes only when the resolved object is a list.
                 If Me.objectType = RemoteObjectType.List Then
@@ -455,7 +455,7 @@ Public Class DestinationSitePage
             End If
             If Not Me.browseDialog Is Nothing Then
                 Me.browseDialog.FoundObjectType = Me.objectType
-                Me.browseDialog.SPBD7 = Me.remoteObject
+                Me.browseDialog.FoundObject = Me.remoteObject
             End If
             If Me.objectType = RemoteObjectType.List Then
                 Me.selectedList = Me.remoteObject
@@ -561,7 +561,7 @@ Public Class DestinationSitePage
                 End If
 
                 Me.browseDialog.FoundObjectType = Me.objectType
-                Me.browseDialog.SPBD7 = Me.remoteObject
+                Me.browseDialog.FoundObject = Me.remoteObject
                 'Opting for authority selected in target
                 Me.credentials = Me.browseDialog.dyq
                 If Me.settings.DestinationSite.UserContextType = 0 Then
