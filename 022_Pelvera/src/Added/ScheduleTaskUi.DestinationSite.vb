@@ -239,7 +239,7 @@ End Namespace
 Namespace c
 
     ''' <summary>
-    ''' The destination page's site browser: the connected web (dyp) and its lists in a tree, the chosen list's fields
+    ''' The destination page's site browser: the connected web (ConnectedSite) and its lists in a tree, the chosen list's fields
     ''' beside it, the tab of the page to return to (ShowMetadataTab: the metadata tab). OK sets the task's target library to the
     ''' chosen list (or the web) and marks the site as connected (ConnectedUrl).
     ''' </summary>
@@ -256,7 +256,7 @@ Namespace c
         Public FoundObjectType As RemoteObjectType
         Public FoundObject As Object
         Public TaskSettings As UpdatingTaskSettings
-        Public dyp As RemoteSite
+        Public ConnectedSite As RemoteSite
         Public dyq As ICredentials
         Public s3WBlZ As Boolean
 
@@ -282,19 +282,19 @@ Namespace c
             MyBase.OnLoad(e)
             PageTabs.SelectedIndex = If(ShowMetadataTab, 0, 1)
             If s3WBlZ Then SiteTree.Nodes.Clear()
-            If SiteTree.Nodes.Count = 0 AndAlso dyp IsNot Nothing Then
-                Dim root As TreeNode = SiteTree.Nodes.Add(dyp.SiteWeb.Url)
-                root.Tag = dyp.SiteWeb.Url
-                For Each list As SPList In dyp.SiteWeb.Lists
+            If SiteTree.Nodes.Count = 0 AndAlso ConnectedSite IsNot Nothing Then
+                Dim root As TreeNode = SiteTree.Nodes.Add(ConnectedSite.SiteWeb.Url)
+                root.Tag = ConnectedSite.SiteWeb.Url
+                For Each list As SPList In ConnectedSite.SiteWeb.Lists
                     If list.Hidden Then Continue For
-                    root.Nodes.Add(New TreeNode(list.Title) With {.Tag = dyp.ListUrl(list)})
+                    root.Nodes.Add(New TreeNode(list.Title) With {.Tag = ConnectedSite.ListUrl(list)})
                 Next
                 root.Expand()
             End If
-            SiteLabel.Text = If(dyp Is Nothing, String.Empty, dyp.SiteWeb.Url)
+            SiteLabel.Text = If(ConnectedSite Is Nothing, String.Empty, ConnectedSite.SiteWeb.Url)
             ' The object the page found at its address is chosen again.
             If FoundObjectType = RemoteObjectType.List AndAlso TypeOf FoundObject Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
-                Dim listUrl As String = dyp.ListUrl(DirectCast(FoundObject, RemoteListItem).List)
+                Dim listUrl As String = ConnectedSite.ListUrl(DirectCast(FoundObject, RemoteListItem).List)
                 For Each node As TreeNode In SiteTree.Nodes(0).Nodes
                     If String.Equals(CStr(node.Tag), listUrl, StringComparison.OrdinalIgnoreCase) Then SiteTree.SelectedNode = node
                 Next
@@ -303,8 +303,8 @@ Namespace c
 
         Private Sub TIggeZ_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
             FieldList.Items.Clear()
-            If e.Node.Parent Is Nothing OrElse dyp Is Nothing Then Return
-            Dim list As SPList = dyp.SiteWeb.GetList(CStr(e.Node.Tag))
+            If e.Node.Parent Is Nothing OrElse ConnectedSite Is Nothing Then Return
+            Dim list As SPList = ConnectedSite.SiteWeb.GetList(CStr(e.Node.Tag))
             If list Is Nothing Then Return
             For Each field As SPField In list.Fields
                 If Not field.Hidden Then FieldList.Items.Add(field.Title)
@@ -313,11 +313,11 @@ Namespace c
 
         Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
             If DialogResult = DialogResult.OK Then
-                If SiteTree.SelectedNode Is Nothing OrElse dyp Is Nothing Then
+                If SiteTree.SelectedNode Is Nothing OrElse ConnectedSite Is Nothing Then
                     e.Cancel = True
                 Else
                     TaskSettings.DestinationSite.TargetLibraryUrl = CStr(SiteTree.SelectedNode.Tag)
-                    ConnectedUrl = dyp.__n35486bd99d56c30be7b46863()
+                    ConnectedUrl = ConnectedSite.__n35486bd99d56c30be7b46863()
                 End If
             End If
             MyBase.OnFormClosing(e)

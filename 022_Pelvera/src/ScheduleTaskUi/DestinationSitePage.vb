@@ -520,7 +520,7 @@ Public Class DestinationSitePage
 
         Try
             Me.browseDialog.TaskSettings = Me.settings
-            Me.browseDialog.dyp = Me.remoteSite
+            Me.browseDialog.ConnectedSite = Me.remoteSite
             Me.browseDialog.dyq = Me.credentials
             Me.browseDialog.s3WBlZ = Me.IsDirty
             Me.browseDialog.ConnectedUrl = Me.UrlTextBox.Tag
