@@ -257,7 +257,7 @@ Namespace c
         Public FoundObject As Object
         Public TaskSettings As UpdatingTaskSettings
         Public ConnectedSite As RemoteSite
-        Public dyq As ICredentials
+        Public SiteCredentials As ICredentials
         Public s3WBlZ As Boolean
 
         Public Sub New()

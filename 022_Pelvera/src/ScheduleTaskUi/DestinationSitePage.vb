@@ -521,7 +521,7 @@ Public Class DestinationSitePage
         Try
             Me.browseDialog.TaskSettings = Me.settings
             Me.browseDialog.ConnectedSite = Me.remoteSite
-            Me.browseDialog.dyq = Me.credentials
+            Me.browseDialog.SiteCredentials = Me.credentials
             Me.browseDialog.s3WBlZ = Me.IsDirty
             Me.browseDialog.ConnectedUrl = Me.UrlTextBox.Tag
             If Me.browseDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
@@ -563,7 +563,7 @@ Public Class DestinationSitePage
                 Me.browseDialog.FoundObjectType = Me.objectType
                 Me.browseDialog.FoundObject = Me.remoteObject
                 'Opting for authority selected in target
-                Me.credentials = Me.browseDialog.dyq
+                Me.credentials = Me.browseDialog.SiteCredentials
                 If Me.settings.DestinationSite.UserContextType = 0 Then
                     Me.CredentialsButton.Text = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
                 Else
