@@ -264,7 +264,7 @@ Namespace c
             Dim split As New SplitContainer With {.Dock = DockStyle.Fill}
             split.Panel1.Controls.Add(SiteTree)
             split.Panel2.Controls.Add(FieldList)
-            AddHandler SiteTree.AfterSelect, AddressOf TIggeZ_AfterSelect
+            AddHandler SiteTree.AfterSelect, AddressOf SiteTree_AfterSelect
             PageTabs.TabPages.Add(New TabPage(MessageText.bvy))
             PageTabs.TabPages.Add(New TabPage(MessageText.bwa))
             Dim okButton As New Button With {.Text = NameOf(DialogResult.OK), .DialogResult = DialogResult.OK}
@@ -301,7 +301,7 @@ Namespace c
             End If
         End Sub
 
-        Private Sub TIggeZ_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
+        Private Sub SiteTree_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
             FieldList.Items.Clear()
             If e.Node.Parent Is Nothing OrElse ConnectedSite Is Nothing Then Return
             Dim list As SPList = ConnectedSite.SiteWeb.GetList(CStr(e.Node.Tag))
