@@ -324,7 +324,7 @@ Namespace c
         End Sub
     End Class
 
-    ''' <summary>032's login dialog as the destination page fills and reads it: current user (dth), account (dti),
+    ''' <summary>032's login dialog as the destination page fills and reads it: current user (UseCurrentUser), account (dti),
     ''' save the password (s8rylZ), and s3WBlZ = 1 when the account differs from the one it was opened with.</summary>
     Public Class CredentialsDialog
         Inherits Pelvera.SharePoint.Remoting.UI.Utilities.CredentialDialog
@@ -337,7 +337,7 @@ Namespace c
             Controls.Add(savePasswordBox)
         End Sub
 
-        Public Property dth As Boolean
+        Public Property UseCurrentUser As Boolean
             Get
                 Return UseCurrentUserContext
             End Get
@@ -366,12 +366,12 @@ Namespace c
 
         Public ReadOnly Property s3WBlZ As Integer
             Get
-                Return If(dth <> openedWithCurrentUser OrElse Not String.Equals(dti, openedWithAccount, StringComparison.OrdinalIgnoreCase), 1, 0)
+                Return If(UseCurrentUser <> openedWithCurrentUser OrElse Not String.Equals(dti, openedWithAccount, StringComparison.OrdinalIgnoreCase), 1, 0)
             End Get
         End Property
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-            openedWithCurrentUser = dth
+            openedWithCurrentUser = UseCurrentUser
             openedWithAccount = dti
             MyBase.OnLoad(e)
         End Sub

@@ -765,10 +765,10 @@ Public Class DestinationSitePage
             ' The dialog is prefilled with the Windows user in current-user mode, or with the
             ' saved name and save-password choice otherwise.
             If Me.settings.DestinationSite.UserContextType = 0 Then
-                credentialsDialog.dth = True
+                credentialsDialog.UseCurrentUser = True
                 credentialsDialog.dti = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
             Else
-                credentialsDialog.dth = False
+                credentialsDialog.UseCurrentUser = False
                 credentialsDialog.dti = Me.settings.DestinationSite.UserContextName
                 credentialsDialog.s8rylZ = Me.settings.DestinationSite.SaveCredential
             End If
@@ -777,7 +777,7 @@ Public Class DestinationSitePage
 
                 Me.credentials = credentialsDialog.Kvmqi
 
-                If credentialsDialog.dth = True Then
+                If credentialsDialog.UseCurrentUser = True Then
                     Me.settings.DestinationSite.UserContextType = Pelvera.DocKIT.AllList.Updating.Model.SiteCredentialType.CurrentUser
                     Me.settings.DestinationSite.UserContextName = String.Empty
                     Me.settings.DestinationSite.SaveCredential = False
