@@ -324,7 +324,7 @@ Namespace c
         End Sub
     End Class
 
-    ''' <summary>032's login dialog as the destination page fills and reads it: current user (UseCurrentUser), account (dti),
+    ''' <summary>032's login dialog as the destination page fills and reads it: current user (UseCurrentUser), account (AccountName),
     ''' save the password (s8rylZ), and s3WBlZ = 1 when the account differs from the one it was opened with.</summary>
     Public Class CredentialsDialog
         Inherits Pelvera.SharePoint.Remoting.UI.Utilities.CredentialDialog
@@ -346,7 +346,7 @@ Namespace c
             End Set
         End Property
 
-        Public Property dti As String
+        Public Property AccountName As String
             Get
                 Return UserName
             End Get
@@ -366,13 +366,13 @@ Namespace c
 
         Public ReadOnly Property s3WBlZ As Integer
             Get
-                Return If(UseCurrentUser <> openedWithCurrentUser OrElse Not String.Equals(dti, openedWithAccount, StringComparison.OrdinalIgnoreCase), 1, 0)
+                Return If(UseCurrentUser <> openedWithCurrentUser OrElse Not String.Equals(AccountName, openedWithAccount, StringComparison.OrdinalIgnoreCase), 1, 0)
             End Get
         End Property
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             openedWithCurrentUser = UseCurrentUser
-            openedWithAccount = dti
+            openedWithAccount = AccountName
             MyBase.OnLoad(e)
         End Sub
     End Class

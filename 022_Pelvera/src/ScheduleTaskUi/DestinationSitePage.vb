@@ -766,10 +766,10 @@ Public Class DestinationSitePage
             ' saved name and save-password choice otherwise.
             If Me.settings.DestinationSite.UserContextType = 0 Then
                 credentialsDialog.UseCurrentUser = True
-                credentialsDialog.dti = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
+                credentialsDialog.AccountName = System.Environment.UserDomainName + MessageText.bbs + System.Environment.UserName
             Else
                 credentialsDialog.UseCurrentUser = False
-                credentialsDialog.dti = Me.settings.DestinationSite.UserContextName
+                credentialsDialog.AccountName = Me.settings.DestinationSite.UserContextName
                 credentialsDialog.s8rylZ = Me.settings.DestinationSite.SaveCredential
             End If
 
@@ -783,7 +783,7 @@ Public Class DestinationSitePage
                     Me.settings.DestinationSite.SaveCredential = False
                 Else
                     Me.settings.DestinationSite.UserContextType = Pelvera.DocKIT.AllList.Updating.Model.SiteCredentialType.Specific
-                    Me.settings.DestinationSite.UserContextName = credentialsDialog.dti
+                    Me.settings.DestinationSite.UserContextName = credentialsDialog.AccountName
                     Me.settings.DestinationSite.SaveCredential = credentialsDialog.s8rylZ
                 End If
                 Me.credentialsChanged = True 'Setting Username changing flag
