@@ -258,7 +258,7 @@ Namespace c
         Public TaskSettings As UpdatingTaskSettings
         Public ConnectedSite As RemoteSite
         Public SiteCredentials As ICredentials
-        Public s3WBlZ As Boolean
+        Public ReloadTree As Boolean
 
         Public Sub New()
             Dim split As New SplitContainer With {.Dock = DockStyle.Fill}
@@ -281,7 +281,7 @@ Namespace c
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
             PageTabs.SelectedIndex = If(ShowMetadataTab, 0, 1)
-            If s3WBlZ Then SiteTree.Nodes.Clear()
+            If ReloadTree Then SiteTree.Nodes.Clear()
             If SiteTree.Nodes.Count = 0 AndAlso ConnectedSite IsNot Nothing Then
                 Dim root As TreeNode = SiteTree.Nodes.Add(ConnectedSite.SiteWeb.Url)
                 root.Tag = ConnectedSite.SiteWeb.Url

@@ -165,7 +165,7 @@ Public Class DestinationSitePage
                 Me.settings = wizardState.dwW4sZH0tA0ZYijfsZ
                 Me.loadedSite = wizardState.dwW4sZH0tA0Z1gC35OZ
                 Me.targetList = wizardState.dwW4sZH0tA0Z1GbP7A
-                Me.browseDialog.s3WBlZ = True
+                Me.browseDialog.ReloadTree = True
                 ' Both views filter the same ContentTable, so metadata rules and delete rules are
                 ' one table split by row filter.
                 Me.metadataView = New DataView(Me.settings.GetUpdateItems().ContentTable)
@@ -522,7 +522,7 @@ Public Class DestinationSitePage
             Me.browseDialog.TaskSettings = Me.settings
             Me.browseDialog.ConnectedSite = Me.remoteSite
             Me.browseDialog.SiteCredentials = Me.credentials
-            Me.browseDialog.s3WBlZ = Me.IsDirty
+            Me.browseDialog.ReloadTree = Me.IsDirty
             Me.browseDialog.ConnectedUrl = Me.UrlTextBox.Tag
             If Me.browseDialog.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
                 If Not Me.settings.GetUpdateItems().ContentTable Is Nothing Then
