@@ -325,7 +325,7 @@ Namespace c
     End Class
 
     ''' <summary>032's login dialog as the destination page fills and reads it: current user (UseCurrentUser), account (AccountName),
-    ''' save the password (s8rylZ), and s3WBlZ = 1 when the account differs from the one it was opened with.</summary>
+    ''' save the password (s8rylZ), and AccountChanged = 1 when the account differs from the one it was opened with.</summary>
     Public Class CredentialsDialog
         Inherits Pelvera.SharePoint.Remoting.UI.Utilities.CredentialDialog
 
@@ -364,7 +364,7 @@ Namespace c
             End Set
         End Property
 
-        Public ReadOnly Property s3WBlZ As Integer
+        Public ReadOnly Property AccountChanged As Integer
             Get
                 Return If(UseCurrentUser <> openedWithCurrentUser OrElse Not String.Equals(AccountName, openedWithAccount, StringComparison.OrdinalIgnoreCase), 1, 0)
             End Get

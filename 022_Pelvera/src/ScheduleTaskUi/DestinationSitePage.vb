@@ -788,9 +788,9 @@ Public Class DestinationSitePage
                 End If
                 Me.credentialsChanged = True 'Setting Username changing flag
                 ' On OK the credentials and settings are updated even when this returns False.
-                ' True needs s3WBlZ = 1 or a pending retry from ConnectToSite, and the retry flag
+                ' True needs AccountChanged = 1 or a pending retry from ConnectToSite, and the retry flag
                 ' is used up here.
-                If credentialsDialog.s3WBlZ = 1 Or Me.retryConnect = 1 Then
+                If credentialsDialog.AccountChanged = 1 Or Me.retryConnect = 1 Then
                     result = True
                     If Me.retryConnect = 1 Then Me.retryConnect = 0
                 Else
