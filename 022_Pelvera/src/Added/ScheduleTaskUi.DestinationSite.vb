@@ -193,7 +193,7 @@ Namespace ExportTaskViews
     Public MustInherit Class TaskWizardState
         Inherits Pelvera.Windows.Application.UI.NavigatorBase
 
-        Public dwW4sZH0tA0ZYijfsZ As UpdatingTaskSettings
+        Public CurrentSettings As UpdatingTaskSettings
         Public dwW4sZH0tA0Z1gC35OZ As RemoteSite
         Public dwW4sZH0tA0Z1GbP7A As RemoteListItem
         Public dwW4sZH0tA0Z1ky573 As RemoteListItem
@@ -201,7 +201,7 @@ Namespace ExportTaskViews
 
         Protected Sub New(ByVal containerPanel As Panel, ByVal settings As UpdatingTaskSettings)
             MyBase.New(containerPanel)
-            dwW4sZH0tA0ZYijfsZ = settings
+            CurrentSettings = settings
         End Sub
     End Class
 

@@ -162,7 +162,7 @@ Public Class DestinationSitePage
                 Dim wizardState As ExportTaskViews.TaskWizardState = DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState)
                 ' From here on the page works on the settings held by the wizard state, not on the
                 ' object passed to the constructor.
-                Me.settings = wizardState.dwW4sZH0tA0ZYijfsZ
+                Me.settings = wizardState.CurrentSettings
                 Me.loadedSite = wizardState.dwW4sZH0tA0Z1gC35OZ
                 Me.targetList = wizardState.dwW4sZH0tA0Z1GbP7A
                 Me.browseDialog.ReloadTree = True

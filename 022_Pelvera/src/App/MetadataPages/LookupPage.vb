@@ -167,7 +167,7 @@ Partial Public Class LookupPage
             ' Puts the placeholder back at index 0 of each column list, so SetComboItem has an
             ' item to fall back to even when no file is loaded.
             ClearLists()
-            taskSettings = DirectCast(CObj(Navigator), ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZYijfsZ
+            taskSettings = DirectCast(CObj(Navigator), ExportTaskViews.TaskWizardState).CurrentSettings
             ' When the text changes, this raises FilePathBox_TextChanged, which fills SheetBox and
             ' selects its first sheet; the sheet check below relies on that list.
             FilePathBox.Text = taskSettings.Lookup.MetadataFile

@@ -173,7 +173,7 @@ Public Class TemplateSelectionPage
             AppHost.WindowRedrawLock.LockWindowPainting(Me.Handle)
             ' This replaces the settings given to the constructor with the wizard's shared state,
             ' so Save writes to the object the other pages see.
-            ProxyViewSettings = CType(Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZYijfsZ
+            ProxyViewSettings = CType(Navigator, ExportTaskViews.TaskWizardState).CurrentSettings
 
             ' The lists are requested before the saved names are looked up below, because
             ' FindStringExact only finds items already in the combo boxes.
