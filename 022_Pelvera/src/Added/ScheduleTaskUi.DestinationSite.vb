@@ -194,7 +194,7 @@ Namespace ExportTaskViews
         Inherits Pelvera.Windows.Application.UI.NavigatorBase
 
         Public CurrentSettings As UpdatingTaskSettings
-        Public dwW4sZH0tA0Z1gC35OZ As RemoteSite
+        Public DestinationWeb As RemoteSite
         Public dwW4sZH0tA0Z1GbP7A As RemoteListItem
         Public dwW4sZH0tA0Z1ky573 As RemoteListItem
         Public dwW4sZH0tA0ZCLLP2 As Boolean

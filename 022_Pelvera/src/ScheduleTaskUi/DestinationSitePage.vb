@@ -163,7 +163,7 @@ Public Class DestinationSitePage
                 ' From here on the page works on the settings held by the wizard state, not on the
                 ' object passed to the constructor.
                 Me.settings = wizardState.CurrentSettings
-                Me.loadedSite = wizardState.dwW4sZH0tA0Z1gC35OZ
+                Me.loadedSite = wizardState.DestinationWeb
                 Me.targetList = wizardState.dwW4sZH0tA0Z1GbP7A
                 Me.browseDialog.ReloadTree = True
                 ' Both views filter the same ContentTable, so metadata rules and delete rules are
@@ -334,7 +334,7 @@ Public Class DestinationSitePage
     End Function
 
     Public Overrides Sub Save()
-        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0Z1gC35OZ = Me.remoteSite
+        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).DestinationWeb = Me.remoteSite
         DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZCLLP2 = Me.siteSupported
         ' With no selection, the list already held by the wizard state stays in place.
         If Not Me.selectedList Is Nothing Then DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0Z1ky573 = Me.selectedList
