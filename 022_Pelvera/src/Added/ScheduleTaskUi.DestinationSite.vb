@@ -195,7 +195,7 @@ Namespace ExportTaskViews
 
         Public CurrentSettings As UpdatingTaskSettings
         Public DestinationWeb As RemoteSite
-        Public dwW4sZH0tA0Z1GbP7A As RemoteListItem
+        Public DestinationList As RemoteListItem
         Public dwW4sZH0tA0Z1ky573 As RemoteListItem
         Public dwW4sZH0tA0ZCLLP2 As Boolean
 

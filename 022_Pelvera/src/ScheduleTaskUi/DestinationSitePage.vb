@@ -164,7 +164,7 @@ Public Class DestinationSitePage
                 ' object passed to the constructor.
                 Me.settings = wizardState.CurrentSettings
                 Me.loadedSite = wizardState.DestinationWeb
-                Me.targetList = wizardState.dwW4sZH0tA0Z1GbP7A
+                Me.targetList = wizardState.DestinationList
                 Me.browseDialog.ReloadTree = True
                 ' Both views filter the same ContentTable, so metadata rules and delete rules are
                 ' one table split by row filter.
