@@ -196,7 +196,7 @@ Namespace ExportTaskViews
         Public CurrentSettings As UpdatingTaskSettings
         Public DestinationWeb As RemoteSite
         Public DestinationList As RemoteListItem
-        Public dwW4sZH0tA0Z1ky573 As RemoteListItem
+        Public ChosenList As RemoteListItem
         Public dwW4sZH0tA0ZCLLP2 As Boolean
 
         Protected Sub New(ByVal containerPanel As Panel, ByVal settings As UpdatingTaskSettings)

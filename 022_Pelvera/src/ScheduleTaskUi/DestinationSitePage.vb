@@ -337,7 +337,7 @@ Public Class DestinationSitePage
         DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).DestinationWeb = Me.remoteSite
         DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZCLLP2 = Me.siteSupported
         ' With no selection, the list already held by the wizard state stays in place.
-        If Not Me.selectedList Is Nothing Then DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0Z1ky573 = Me.selectedList
+        If Not Me.selectedList Is Nothing Then DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).ChosenList = Me.selectedList
         Me.StatusLabel.Text = MessageText.bwj
         Me.Navigator.IsDirty = True
         MyBase.Save()
@@ -545,7 +545,7 @@ Public Class DestinationSitePage
                 If Me.objectType = RemoteObjectType.List Then
 
                     Me.selectedList = Me.remoteObject
-                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0Z1ky573 = Me.selectedList
+                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).ChosenList = Me.selectedList
                     If Not String.IsNullOrEmpty(Me.settings.DestinationSite.TargetLibraryUrl) Then
                         If Not String.Equals(Me.UrlTextBox.Text, Me.settings.DestinationSite.TargetLibraryUrl, StringComparison.InvariantCultureIgnoreCase) Then
                             ' TextChanged is detached while the library URL is written back.
@@ -704,8 +704,8 @@ Public Class DestinationSitePage
         Try
             wizardState = DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState)
             ' The list stored in the wizard state takes precedence over this page's own selection.
-            If Not wizardState.dwW4sZH0tA0Z1ky573 Is Nothing Then
-                ruleEditor = New ExportTaskViews.RuleEditorDialog(Me.settings, wizardState.dwW4sZH0tA0Z1ky573, action, Me.credentials)
+            If Not wizardState.ChosenList Is Nothing Then
+                ruleEditor = New ExportTaskViews.RuleEditorDialog(Me.settings, wizardState.ChosenList, action, Me.credentials)
             Else
                 ruleEditor = New ExportTaskViews.RuleEditorDialog(Me.settings, Me.selectedList, action, Me.credentials)
             End If
@@ -730,8 +730,8 @@ Public Class DestinationSitePage
                 ' Details are shown only for lists and document libraries; for other types nothing
                 ' opens.
                 If Me.objectType = RemoteObjectType.List Or Me.objectType = RemoteObjectType.DocumentLibrary Then
-                    If Not wizardState.dwW4sZH0tA0Z1ky573 Is Nothing Then
-                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(wizardState.dwW4sZH0tA0Z1ky573.GetWeb(), wizardState.dwW4sZH0tA0Z1ky573, Me.settings, Me.Navigator, Me.credentials)
+                    If Not wizardState.ChosenList Is Nothing Then
+                        detailsDialog = New ExportTaskViews.MetadataDetailsDialog(wizardState.ChosenList.GetWeb(), wizardState.ChosenList, Me.settings, Me.Navigator, Me.credentials)
                     Else
                         detailsDialog = New ExportTaskViews.MetadataDetailsDialog(Me.selectedList.GetWeb(), Me.selectedList, Me.settings, Me.Navigator, Me.credentials)
                     End If
