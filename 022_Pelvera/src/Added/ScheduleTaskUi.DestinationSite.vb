@@ -197,7 +197,7 @@ Namespace ExportTaskViews
         Public DestinationWeb As RemoteSite
         Public DestinationList As RemoteListItem
         Public ChosenList As RemoteListItem
-        Public dwW4sZH0tA0ZCLLP2 As Boolean
+        Public IsSiteSupported As Boolean
 
         Protected Sub New(ByVal containerPanel As Panel, ByVal settings As UpdatingTaskSettings)
             MyBase.New(containerPanel)

@@ -335,7 +335,7 @@ Public Class DestinationSitePage
 
     Public Overrides Sub Save()
         DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).DestinationWeb = Me.remoteSite
-        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZCLLP2 = Me.siteSupported
+        DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).IsSiteSupported = Me.siteSupported
         ' With no selection, the list already held by the wizard state stays in place.
         If Not Me.selectedList Is Nothing Then DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).ChosenList = Me.selectedList
         Me.StatusLabel.Text = MessageText.bwj
@@ -400,7 +400,7 @@ Public Class DestinationSitePage
                 ' previous value stays and is saved.
                 If Not Me.remoteSite.__nb51a80b70327edd44be69cbd.__n1c94c7bc37d47bde89cffede = 0 Then
                     Me.siteSupported = ListUpdaterEngine.__nc9da59e6f92725ceed51187c.CanConnect(remoteSite.__n35486bd99d56c30be7b46863, Me.connection)
-                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZCLLP2 = Me.siteSupported
+                    DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).IsSiteSupported = Me.siteSupported
                 End If
             ElseIf taskName = MessageText.bvn Then
                 taskRunner.SetMarqueeStyle(True)
