@@ -196,7 +196,7 @@ End Namespace
 Namespace ResultGridSupport
 
     Friend Delegate Function AddRowDelegate(ByVal row As DataGridViewRow) As Integer
-    Friend Delegate Sub at(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)
+    Friend Delegate Sub InsertRowDelegate(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)
     Friend Delegate Sub au()
     Friend Delegate Function ax(ByVal columnName As String, ByVal headerText As String) As Integer
 

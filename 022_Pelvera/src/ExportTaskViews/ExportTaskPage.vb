@@ -1608,7 +1608,7 @@ Partial Public Class ExportTaskPage
 
         ' An index at or past the row count appends the row instead.
         If index < grid.Rows.Count Then
-            grid.Invoke(New at(AddressOf grid.Rows.Insert), New Object() {index, row})
+            grid.Invoke(New InsertRowDelegate(AddressOf grid.Rows.Insert), New Object() {index, row})
 
         Else
             grid.Invoke(New AddRowDelegate(AddressOf grid.Rows.Add), New Object() {row})
