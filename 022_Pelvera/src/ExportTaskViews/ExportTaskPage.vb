@@ -1622,7 +1622,7 @@ Partial Public Class ExportTaskPage
     ''' <param name="grid">Contains grid view to clear data.</param>
     ''' <remarks></remarks>
     Private Sub ClearGridRows(ByVal grid As DataGridView)
-        grid.Invoke(New au(AddressOf grid.Rows.Clear))
+        grid.Invoke(New ClearRowsDelegate(AddressOf grid.Rows.Clear))
     End Sub
 
     ''' <summary>
