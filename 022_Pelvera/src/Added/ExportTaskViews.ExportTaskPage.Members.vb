@@ -198,7 +198,7 @@ Namespace ResultGridSupport
     Friend Delegate Function AddRowDelegate(ByVal row As DataGridViewRow) As Integer
     Friend Delegate Sub InsertRowDelegate(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)
     Friend Delegate Sub ClearRowsDelegate()
-    Friend Delegate Function ax(ByVal columnName As String, ByVal headerText As String) As Integer
+    Friend Delegate Function AddColumnDelegate(ByVal columnName As String, ByVal headerText As String) As Integer
 
     ''' <summary>The OLE DB connection string of an activity-log file (the table to read comes back in the second argument).</summary>
     Friend NotInheritable Class SheetReader

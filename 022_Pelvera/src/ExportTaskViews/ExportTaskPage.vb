@@ -1649,7 +1649,7 @@ Partial Public Class ExportTaskPage
 
         ' Columns.Add runs through Invoke and returns the new column's index, which is then used
         ' to set the value type.
-        Dim columnIndex As Integer = CInt(grid.Invoke(New ax(AddressOf grid.Columns.Add), New Object() {columnName, caption}))
+        Dim columnIndex As Integer = CInt(grid.Invoke(New AddColumnDelegate(AddressOf grid.Columns.Add), New Object() {columnName, caption}))
         grid.Columns.Item(columnIndex).ValueType = valueType
 
     End Sub
