@@ -89,7 +89,7 @@ Namespace ExportTaskViews
         Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)
         Sub OnEndPage()
         Sub OnEnd()
-        ReadOnly Property ebb As String
+        ReadOnly Property ProcessText As String
         ReadOnly Property ebc As Long
         Property ebd As Long
     End Interface

@@ -626,7 +626,7 @@ Partial Public Class ExportTaskPage
                             libraryIndex += 1
                             ' Progress is the share of libraries done, so the 3rd of 4 reports 75.
                             ' libraryCount is at least 1 inside this loop.
-                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
                         Else
 
                             If libraryRows.Length > 0 Then
@@ -645,7 +645,7 @@ Partial Public Class ExportTaskPage
                                 writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
                             End If
                             libraryIndex += 1
-                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
                         End If
                     Next
                 End If
@@ -657,7 +657,7 @@ Partial Public Class ExportTaskPage
             ' CommitBatch hands over the collected rows; for the table writers this is the adapter
             ' update into the sheet.
             writer.OnEndPage()
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
@@ -852,7 +852,7 @@ Partial Public Class ExportTaskPage
             End If
 
             writer.OnEndPage()
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
         Finally
@@ -1003,7 +1003,7 @@ Partial Public Class ExportTaskPage
                                 processed += 1
                                 ' The "/" operator divides as Double, so 2 of 3 rows gives 66.67,
                                 ' which CInt turns into 67.
-                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
                                 ' This exits only the inner loop. The Finally still commits the
                                 ' partial batch, and the check after the Try then ends the outer
                                 ' loop.
@@ -1014,7 +1014,7 @@ Partial Public Class ExportTaskPage
                             ' commits the rows added before the failure.
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cok(), ex.Message})
-                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.OnEndPage()
                         End Try
@@ -1038,7 +1038,7 @@ Partial Public Class ExportTaskPage
                         ' sheet column order instead.
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, (severity = -5))
                         processed += 1
-                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
                         If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
                 End If
@@ -1047,7 +1047,7 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {String.Empty, MessageText.com()}, False)
             End If
 
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
             writer.OnEnd()
 
         Catch ex As Exception
@@ -1161,13 +1161,13 @@ Partial Public Class ExportTaskPage
                                 Dim secondValue As Double = 0.0
                                 writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                                 processed += 1
-                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
                                 If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                             End While
                         Catch ex As Exception
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
-                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.OnEndPage()
                         End Try
@@ -1179,7 +1179,7 @@ Partial Public Class ExportTaskPage
                         Dim secondValue As Double = 0.0
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                         processed += 1
-                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
                         If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
                 End If
@@ -1281,13 +1281,13 @@ Partial Public Class ExportTaskPage
                             ' sheet table.
                             writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                             processed += 1
-                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, CInt(processed / batchSize * 100))
+                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
                             If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                         End While
                     Catch ex As Exception
                         isReady = False
                         LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
-                        MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ebb, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         writer.OnEndPage()
                     End Try
@@ -1452,7 +1452,7 @@ Partial Public Class ExportTaskPage
             End If
 
             writer.OnEndPage()
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ebb, 100)
+            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
         Finally
@@ -2019,7 +2019,7 @@ Partial Public Class ExportTaskPage
             rowCount = 0
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements ay.ProcessText
             Get
                 Return title
             End Get
@@ -2106,7 +2106,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjy(), OleDb.OleDbType.VarChar, 1024, MessageText.cjz()).IsNullable = True
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements ay.ProcessText
             Get
                 Return MessageText.cju()
             End Get
@@ -2226,7 +2226,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024, MessageText.cjd()).IsNullable = True
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements ay.ProcessText
             Get
                 Return MessageText.cjm()
             End Get
@@ -2366,7 +2366,7 @@ Partial Public Class ExportTaskPage
         Public Sub Open() Implements ay.OnStart
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements ay.ProcessText
             Get
                 Return Nothing
             End Get
@@ -2547,7 +2547,7 @@ Partial Public Class ExportTaskPage
             End Get
         End Property
 
-        Public ReadOnly Property Caption As String Implements ay.ebb
+        Public ReadOnly Property Caption As String Implements ay.ProcessText
             Get
                 Return MessageText.ciq()
             End Get
