@@ -90,7 +90,7 @@ Namespace ExportTaskViews
         Sub OnEndPage()
         Sub OnEnd()
         ReadOnly Property ProcessText As String
-        ReadOnly Property ebc As Long
+        ReadOnly Property PageRowCount As Long
         Property ebd As Long
     End Interface
 

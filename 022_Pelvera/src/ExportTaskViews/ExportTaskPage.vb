@@ -994,7 +994,7 @@ Partial Public Class ExportTaskPage
                         Try
                             writer.OnBeginPage()
                             processed = 0
-                            batchSize = writer.ebc
+                            batchSize = writer.PageRowCount
                             While processed < batchSize AndAlso reader.Read()
                                 Dim firstValue As Double = 0.0
                                 Dim secondValue As Double = 0.0
@@ -1155,7 +1155,7 @@ Partial Public Class ExportTaskPage
                         Try
                             writer.OnBeginPage()
                             processed = 0
-                            batchSize = writer.ebc
+                            batchSize = writer.PageRowCount
                             While processed < batchSize AndAlso reader.Read()
                                 Dim firstValue As Double = 0.0
                                 Dim secondValue As Double = 0.0
@@ -1273,7 +1273,7 @@ Partial Public Class ExportTaskPage
                     Try
                         writer.OnBeginPage()
                         processed = 0
-                        batchSize = writer.ebc
+                        batchSize = writer.PageRowCount
                         While processed < batchSize AndAlso reader.Read()
                             Dim firstValue As Double = 0.0
                             ' Six values in the order of the source grid columns set in
@@ -2039,7 +2039,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
             Get
                 Return rowCount
             End Get
@@ -2154,7 +2154,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
             Get
                 Return 0
             End Get
@@ -2272,7 +2272,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
             Get
                 Return 0
             End Get
@@ -2448,7 +2448,7 @@ Partial Public Class ExportTaskPage
         ''' Size of the current batch. The loaders read it right after BeginBatch and use it as the
         ''' row limit of the inner read loop.
         ''' </summary>
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
             Get
                 Return batchSize
             End Get
@@ -2541,7 +2541,7 @@ Partial Public Class ExportTaskPage
         Public Sub Open() Implements ay.OnStart
         End Sub
 
-        Public ReadOnly Property TotalCount As Long Implements ay.ebc
+        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
             Get
                 Return batchSize
             End Get
