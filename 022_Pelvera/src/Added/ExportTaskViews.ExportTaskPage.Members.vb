@@ -91,7 +91,7 @@ Namespace ExportTaskViews
         Sub OnEnd()
         ReadOnly Property ProcessText As String
         ReadOnly Property PageRowCount As Long
-        Property ebd As Long
+        Property TotalRowCount As Long
     End Interface
 
     ''' <summary>The progress window's members under the names the page calls.</summary>

@@ -979,7 +979,7 @@ Partial Public Class ExportTaskPage
 
             ' Must be set before the first BeginBatch, which takes its batch size from this count.
             ' For a GridRowWriter this value also becomes the size of its single pass.
-            writer.ebd = totalCount
+            writer.TotalRowCount = totalCount
             writer.OnStart()
             ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
@@ -990,7 +990,7 @@ Partial Public Class ExportTaskPage
                 ' the single pass below, which reads at most totalCount rows.
                 If TypeOf writer Is PagedTableWriter Then
 
-                    While writer.ebd > 0 And isReady
+                    While writer.TotalRowCount > 0 And isReady
                         Try
                             writer.OnBeginPage()
                             processed = 0
@@ -1141,7 +1141,7 @@ Partial Public Class ExportTaskPage
         Dim batchSize As Int64 = totalCount
         Try
 
-            writer.ebd = totalCount
+            writer.TotalRowCount = totalCount
             writer.OnStart()
             ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
@@ -1151,7 +1151,7 @@ Partial Public Class ExportTaskPage
                 ' everything in one pass below.
                 If TypeOf writer Is ChunkedTableWriter Then
 
-                    While writer.ebd > 0 And isReady
+                    While writer.TotalRowCount > 0 And isReady
                         Try
                             writer.OnBeginPage()
                             processed = 0
@@ -1264,12 +1264,12 @@ Partial Public Class ExportTaskPage
         Dim batchSize As Int64 = totalCount
         Try
 
-            writer.ebd = totalCount
+            writer.TotalRowCount = totalCount
             writer.OnStart()
             ProgressWindow.__nf0af8cc65dc0498c2851cd99(True)
 
             If isReady And batchSize > 0 And Not (reader Is Nothing) Then
-                While writer.ebd > 0 And isReady
+                While writer.TotalRowCount > 0 And isReady
                     Try
                         writer.OnBeginPage()
                         processed = 0
@@ -2030,7 +2030,7 @@ Partial Public Class ExportTaskPage
         ''' set it to the total before the first batch, and CommitBatch resets it to 0. Their "While
         ''' ProcessedCount &gt; 0" loops therefore run exactly one pass when the target is a grid.
         ''' </summary>
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements ay.TotalRowCount
             Get
                 Return rowCount
             End Get
@@ -2146,7 +2146,7 @@ Partial Public Class ExportTaskPage
             GC.SuppressFinalize(Me)
         End Sub
 
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements ay.TotalRowCount
             Get
                 Return 0
             End Get
@@ -2264,7 +2264,7 @@ Partial Public Class ExportTaskPage
             GC.SuppressFinalize(Me)
         End Sub
 
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements ay.TotalRowCount
             Get
                 Return 0
             End Get
@@ -2435,7 +2435,7 @@ Partial Public Class ExportTaskPage
         ''' Holds the rows still to be handed out to later batches, not the rows already done. The
         ''' loaders keep calling BeginBatch while it is above 0.
         ''' </summary>
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements ay.TotalRowCount
             Get
                 Return remaining
             End Get
@@ -2553,7 +2553,7 @@ Partial Public Class ExportTaskPage
             End Get
         End Property
 
-        Public Property ProcessedCount As Long Implements ay.ebd
+        Public Property ProcessedCount As Long Implements ay.TotalRowCount
             Get
                 Return remaining
             End Get
