@@ -14,7 +14,7 @@
 ' - ValueFormatter (project import) = 027's TextUtilities.FilterQuoter, a row filter's quoted value;
 ' - c.LookupDialog: the built data file viewer DataFileViewerDialog (dtw = DataFilePageReader, dtx =
 '   PrepareRowCountByItself, sACVt = UpdateItemsMode, xphEZZ = IsUpdateMode, as the built viewer sets them);
-' - ExportTaskViews.ay: the row writers' contract (the built viewer's private IActivityHandler, other member names), and
+' - ExportTaskViews.IRowWriter: the row writers' contract (the built viewer's private IActivityHandler, other member names), and
 '   the grid writer's Open (= the built GridViewLoadHandler.OnPrepare: lock painting, clear rows, size columns);
 ' - ListUpdaterEngine.TaskRunnerCore: the runner whose data sets the loaders read (023's ListUpdaterEngine/TaskRunnerCore*.cs, out of the build, is
 '   an obfuscated version of TaskRunnerCore: this class joins the names the page calls to the engine TaskRunnerCore);
@@ -69,7 +69,7 @@ Namespace ExportTaskViews
         Partial Private Class GridRowWriter
 
             ''' <summary>Locks the grid's painting, clears its rows and sizes its columns before the first row; EndLoad unlocks.</summary>
-            Public Sub Open() Implements ay.OnStart
+            Public Sub Open() Implements IRowWriter.OnStart
                 AppHost.WindowRedrawLock.LockWindowPainting(grid.Handle)
                 owner.ClearGridRows(grid)
                 grid.Invoke(New Action(Of DataGridView)(AddressOf owner.FitColumns), New Object() {grid})
@@ -83,7 +83,7 @@ Namespace ExportTaskViews
     ''' A loader's target: Open runs once, BeginBatch/AddRow/CommitBatch for each batch, EndLoad last; Caption is the
     ''' progress text, ProcessedCount the rows still to read and TotalCount those of the current batch.
     ''' </summary>
-    Friend Interface ay
+    Friend Interface IRowWriter
         Sub OnStart()
         Sub OnBeginPage()
         Sub AppendRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False)

@@ -407,7 +407,7 @@ Partial Public Class ExportTaskPage
     ''' and the cls() library settings file. Without the result file only the cmy() row is written.
     ''' LoadExportDetails and LoadLibrarySettings start with the same read sequence.
     ''' </summary>
-    Private Sub LoadStatistics(ByVal writer As ay)
+    Private Sub LoadStatistics(ByVal writer As IRowWriter)
         Dim hasResult As Boolean = False
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
@@ -673,7 +673,7 @@ Partial Public Class ExportTaskPage
     ''' Writes the task detail rows first, then one block per export pair with its content types and
     ''' associated fields. Read errors follow the same path as in LoadStatistics.
     ''' </summary>
-    Private Sub LoadExportDetails(ByVal writer As ay)
+    Private Sub LoadExportDetails(ByVal writer As IRowWriter)
         Dim hasResult As Boolean = False
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
@@ -866,7 +866,7 @@ Partial Public Class ExportTaskPage
     ''' counts rows and opens the reader, and the second block streams rows into the writer. The
     ''' parameter order is errors, warnings, ignored, success, unlike LoadMetadataLog.
     ''' </summary>
-    Private Sub LoadActivityLog(ByVal writer As ay, Optional ByVal showErrors As Boolean = True, Optional ByVal showWarnings As Boolean = True, Optional ByVal showIgnored As Boolean = True, Optional ByVal showSuccess As Boolean = True)
+    Private Sub LoadActivityLog(ByVal writer As IRowWriter, Optional ByVal showErrors As Boolean = True, Optional ByVal showWarnings As Boolean = True, Optional ByVal showIgnored As Boolean = True, Optional ByVal showSuccess As Boolean = True)
 
         Dim connection As OleDb.OleDbConnection = Nothing
         Dim reader As OleDb.OleDbDataReader = Nothing
@@ -1073,7 +1073,7 @@ Partial Public Class ExportTaskPage
     ''' only the warning and error categories. The parameters take warnings first and errors second,
     ''' and every caller passes the buttons in that order.
     ''' </summary>
-    Private Sub LoadMetadataLog(ByVal writer As ay, Optional ByVal showWarnings As Boolean = True, Optional ByVal showErrors As Boolean = True)
+    Private Sub LoadMetadataLog(ByVal writer As IRowWriter, Optional ByVal showWarnings As Boolean = True, Optional ByVal showErrors As Boolean = True)
 
         Dim connection As OleDb.OleDbConnection = Nothing
         Dim reader As OleDb.OleDbDataReader = Nothing
@@ -1215,7 +1215,7 @@ Partial Public Class ExportTaskPage
     ''' runs the batch loop, and a GridRowWriter limits that loop to one pass by resetting its count
     ''' in CommitBatch.
     ''' </summary>
-    Private Sub LoadSourceLog(ByVal writer As ay)
+    Private Sub LoadSourceLog(ByVal writer As IRowWriter)
 
         Dim connection As OleDb.OleDbConnection = Nothing
         Dim reader As OleDb.OleDbDataReader = Nothing
@@ -1317,7 +1317,7 @@ Partial Public Class ExportTaskPage
     ''' Writes one block per library: a title row numbered from 1 with the status, then the flags,
     ''' content types and columns, then a blank row.
     ''' </summary>
-    Private Sub LoadLibrarySettings(ByVal writer As ay)
+    Private Sub LoadLibrarySettings(ByVal writer As IRowWriter)
         Dim hasResult As Boolean = False
         Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
@@ -1977,7 +1977,7 @@ Partial Public Class ExportTaskPage
 #Region " Row Writers "
 
     Partial Private Class GridRowWriter
-        Implements ay
+        Implements IRowWriter
 
         ''' <summary>
         ''' Writes loader rows straight into a grid, so BeginBatch and CommitBatch have no storage
@@ -1994,7 +1994,7 @@ Partial Public Class ExportTaskPage
             title = text
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If link Then
                 owner.AddLinkRow(grid, values, True, 2)
             Else
@@ -2002,24 +2002,24 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.OnBeginPage
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
         End Sub
 
         ''' <summary>
         ''' Calls LockWindowPainting with IntPtr.Zero, the same call that ends each rebuild in Initialize.
         ''' </summary>
-        Public Sub EndLoad() Implements ay.OnEnd
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
             WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
         End Sub
 
-        Public Sub CommitBatch() Implements ay.OnEndPage
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
             ' Resetting to 0 is what ends the batch loop in LoadSourceLog and the paged loops
             ' after one pass. A grid never gets a second batch, so the first inner loop must read
             ' every row.
             rowCount = 0
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ProcessText
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return title
             End Get
@@ -2030,7 +2030,7 @@ Partial Public Class ExportTaskPage
         ''' set it to the total before the first batch, and CommitBatch resets it to 0. Their "While
         ''' ProcessedCount &gt; 0" loops therefore run exactly one pass when the target is a grid.
         ''' </summary>
-        Public Property ProcessedCount As Long Implements ay.TotalRowCount
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return rowCount
             End Get
@@ -2039,7 +2039,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return rowCount
             End Get
@@ -2047,7 +2047,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class StatisticsTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Buffers the statistics rows in a DataTable filled from the cjv() query. Nothing reaches
@@ -2068,20 +2068,20 @@ Partial Public Class ExportTaskPage
             connectionString = connectionText
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.OnBeginPage
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.OnEnd
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
-        Public Sub CommitBatch() Implements ay.OnEndPage
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjw())
@@ -2091,7 +2091,7 @@ Partial Public Class ExportTaskPage
         ''' Fill reads the sheet's current columns into table. AddRow later fills those columns by
         ''' position, so the loader's value order has to follow the sheet's column order.
         ''' </summary>
-        Public Sub Open() Implements ay.OnStart
+        Public Sub Open() Implements IRowWriter.OnStart
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
             adapter = New OleDb.OleDbDataAdapter(MessageText.cjv(), connection)
@@ -2106,7 +2106,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjy(), OleDb.OleDbType.VarChar, 1024, MessageText.cjz()).IsNullable = True
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ProcessText
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return MessageText.cju()
             End Get
@@ -2146,7 +2146,7 @@ Partial Public Class ExportTaskPage
             GC.SuppressFinalize(Me)
         End Sub
 
-        Public Property ProcessedCount As Long Implements ay.TotalRowCount
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return 0
             End Get
@@ -2154,7 +2154,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return 0
             End Get
@@ -2162,7 +2162,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class DetailsTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Same buffering as StatisticsTableWriter, with three columns: cjq(), bxq() and cjd().
@@ -2194,26 +2194,26 @@ Partial Public Class ExportTaskPage
             sheetName = name
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.OnBeginPage
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.OnEnd
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
-        Public Sub CommitBatch() Implements ay.OnEndPage
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cjs(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjn())
         End Sub
 
-        Public Sub Open() Implements ay.OnStart
+        Public Sub Open() Implements IRowWriter.OnStart
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
             adapter = New OleDb.OleDbDataAdapter(MessageText.cit() & sheetName & MessageText.ciu(), connection)
@@ -2226,7 +2226,7 @@ Partial Public Class ExportTaskPage
             adapter.InsertCommand.Parameters.Add(MessageText.cjc(), OleDb.OleDbType.VarChar, 1024, MessageText.cjd()).IsNullable = True
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ProcessText
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return MessageText.cjm()
             End Get
@@ -2264,7 +2264,7 @@ Partial Public Class ExportTaskPage
             GC.SuppressFinalize(Me)
         End Sub
 
-        Public Property ProcessedCount As Long Implements ay.TotalRowCount
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return 0
             End Get
@@ -2272,7 +2272,7 @@ Partial Public Class ExportTaskPage
             End Set
         End Property
 
-        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return 0
             End Get
@@ -2280,7 +2280,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class PagedTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Same batching as ChunkedTableWriter, but sheet names are built from cjj() and Caption is
@@ -2308,13 +2308,13 @@ Partial Public Class ExportTaskPage
             connectionString = connectionText
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
         End Sub
 
-        Public Sub BeginBatch() Implements ay.OnBeginPage
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
             ' Each batch takes at most 65535 rows from the remaining count and gets a sheet of its
             ' own. For 150000 rows the batches are 65535, 65535 and 18930, written to three sheets
             ' with indexes 0, 1 and 2.
@@ -2344,7 +2344,7 @@ Partial Public Class ExportTaskPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.OnEnd
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
         ''' <summary>
@@ -2352,7 +2352,7 @@ Partial Public Class ExportTaskPage
         ''' connection. The next BeginBatch creates the next sheet and opens a fresh connection for
         ''' it.
         ''' </summary>
-        Public Sub CommitBatch() Implements ay.OnEndPage
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjl())
@@ -2363,10 +2363,10 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub Open() Implements ay.OnStart
+        Public Sub Open() Implements IRowWriter.OnStart
         End Sub
 
-        Public ReadOnly Property Caption As String Implements ay.ProcessText
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return Nothing
             End Get
@@ -2435,7 +2435,7 @@ Partial Public Class ExportTaskPage
         ''' Holds the rows still to be handed out to later batches, not the rows already done. The
         ''' loaders keep calling BeginBatch while it is above 0.
         ''' </summary>
-        Public Property ProcessedCount As Long Implements ay.TotalRowCount
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return remaining
             End Get
@@ -2448,7 +2448,7 @@ Partial Public Class ExportTaskPage
         ''' Size of the current batch. The loaders read it right after BeginBatch and use it as the
         ''' row limit of the inner read loop.
         ''' </summary>
-        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return batchSize
             End Get
@@ -2456,7 +2456,7 @@ Partial Public Class ExportTaskPage
     End Class
 
     Private Class ChunkedTableWriter
-        Implements ay, IDisposable
+        Implements IRowWriter, IDisposable
 
         ''' <summary>
         ''' Writes log rows into a series of sheets named from baseName, with at most 65535 rows per
@@ -2487,7 +2487,7 @@ Partial Public Class ExportTaskPage
             baseName = name
         End Sub
 
-        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements ay.AppendRow
+        Public Sub AddRow(ByVal values() As Object, Optional ByVal bold As Boolean = False, Optional ByVal link As Boolean = False, Optional ByVal highlight As Boolean = False) Implements IRowWriter.AppendRow
             If table IsNot Nothing Then
                 owner.AddTableRow(table, values)
             End If
@@ -2497,7 +2497,7 @@ Partial Public Class ExportTaskPage
         ''' Same per-sheet batching as PagedTableWriter; the connection opened here is closed in
         ''' CommitBatch.
         ''' </summary>
-        Public Sub BeginBatch() Implements ay.OnBeginPage
+        Public Sub BeginBatch() Implements IRowWriter.OnBeginPage
             If remaining >= 65535 Then
                 batchSize = 65535
                 remaining = remaining - 65535
@@ -2524,10 +2524,10 @@ Partial Public Class ExportTaskPage
             owner.ProgressWindow.SetMarqueeStyle(False)
         End Sub
 
-        Public Sub EndLoad() Implements ay.OnEnd
+        Public Sub EndLoad() Implements IRowWriter.OnEnd
         End Sub
 
-        Public Sub CommitBatch() Implements ay.OnEndPage
+        Public Sub CommitBatch() Implements IRowWriter.OnEndPage
             owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cis())
@@ -2538,22 +2538,22 @@ Partial Public Class ExportTaskPage
             End If
         End Sub
 
-        Public Sub Open() Implements ay.OnStart
+        Public Sub Open() Implements IRowWriter.OnStart
         End Sub
 
-        Public ReadOnly Property TotalCount As Long Implements ay.PageRowCount
+        Public ReadOnly Property TotalCount As Long Implements IRowWriter.PageRowCount
             Get
                 Return batchSize
             End Get
         End Property
 
-        Public ReadOnly Property Caption As String Implements ay.ProcessText
+        Public ReadOnly Property Caption As String Implements IRowWriter.ProcessText
             Get
                 Return MessageText.ciq()
             End Get
         End Property
 
-        Public Property ProcessedCount As Long Implements ay.TotalRowCount
+        Public Property ProcessedCount As Long Implements IRowWriter.TotalRowCount
             Get
                 Return remaining
             End Get
