@@ -1680,7 +1680,7 @@ Partial Public Class ExportTaskPage
                 settings.SetPaginate(True)
                 settings.GetUpdateItems().FilterString = MessageText.ckv()
                 settings.GetUpdateItems().Fields = MessageText.ckw()
-                dialog.dtw = settings.GetUpdateItems()
+                dialog.FilePageReader = settings.GetUpdateItems()
                 dialog.dtx = True
                 dialog.sACVt = True
                 dialog.xphEZZ = True
@@ -1696,7 +1696,7 @@ Partial Public Class ExportTaskPage
                 settings.SetPaginate(True)
                 settings.GetUpdateItems().FilterString = MessageText.cla()
                 settings.GetUpdateItems().Fields = MessageText.ckw()
-                dialog.dtw = settings.GetUpdateItems()
+                dialog.FilePageReader = settings.GetUpdateItems()
                 dialog.dtx = True
                 dialog.sACVt = True
                 dialog.xphEZZ = False
@@ -1713,7 +1713,7 @@ Partial Public Class ExportTaskPage
                 If IO.File.Exists(settings.Lookup.MetadataFile) Then
                     settings.Lookup.FileName = settings.Lookup.MetadataFile
                     settings.Lookup.SheetName = settings.Lookup.MetadataSheet
-                    dialog.dtw = settings.Lookup
+                    dialog.FilePageReader = settings.Lookup
                     dialog.dtx = True
                     dialog.sACVt = False
                     dialog.xphEZZ = True
@@ -1730,7 +1730,7 @@ Partial Public Class ExportTaskPage
                 If IO.File.Exists(settings.BatchOptions.BatchFileName) Then
                     settings.Lookup.FileName = settings.BatchOptions.BatchFileName
                     settings.Lookup.SheetName = settings.BatchOptions.BatchSheetName
-                    dialog.dtw = settings.Lookup
+                    dialog.FilePageReader = settings.Lookup
                     dialog.dtx = True
                     dialog.sACVt = False
                     dialog.xphEZZ = True

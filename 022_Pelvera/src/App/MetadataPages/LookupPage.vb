@@ -148,7 +148,7 @@ Partial Public Class LookupPage
         taskSettings.Lookup.FileName = FilePathBox.Text.ToLower
         taskSettings.Lookup.SheetName = SheetBox.Text.ToString
         pvf.dty = rowCount
-        pvf.dtw = taskSettings.Lookup
+        pvf.FilePageReader = taskSettings.Lookup
         pvf.ShowDialog()
         pvf = Nothing
         FindForm.Refresh()
