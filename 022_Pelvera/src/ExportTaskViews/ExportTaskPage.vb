@@ -1681,7 +1681,7 @@ Partial Public Class ExportTaskPage
                 settings.GetUpdateItems().FilterString = MessageText.ckv()
                 settings.GetUpdateItems().Fields = MessageText.ckw()
                 dialog.FilePageReader = settings.GetUpdateItems()
-                dialog.dtx = True
+                dialog.CountsRowsItself = True
                 dialog.sACVt = True
                 dialog.xphEZZ = True
                 ' The owner window comes from a late-bound CallByName that reads the member named
@@ -1697,7 +1697,7 @@ Partial Public Class ExportTaskPage
                 settings.GetUpdateItems().FilterString = MessageText.cla()
                 settings.GetUpdateItems().Fields = MessageText.ckw()
                 dialog.FilePageReader = settings.GetUpdateItems()
-                dialog.dtx = True
+                dialog.CountsRowsItself = True
                 dialog.sACVt = True
                 dialog.xphEZZ = False
                 dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
@@ -1714,7 +1714,7 @@ Partial Public Class ExportTaskPage
                     settings.Lookup.FileName = settings.Lookup.MetadataFile
                     settings.Lookup.SheetName = settings.Lookup.MetadataSheet
                     dialog.FilePageReader = settings.Lookup
-                    dialog.dtx = True
+                    dialog.CountsRowsItself = True
                     dialog.sACVt = False
                     dialog.xphEZZ = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
@@ -1731,7 +1731,7 @@ Partial Public Class ExportTaskPage
                     settings.Lookup.FileName = settings.BatchOptions.BatchFileName
                     settings.Lookup.SheetName = settings.BatchOptions.BatchSheetName
                     dialog.FilePageReader = settings.Lookup
-                    dialog.dtx = True
+                    dialog.CountsRowsItself = True
                     dialog.sACVt = False
                     dialog.xphEZZ = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
