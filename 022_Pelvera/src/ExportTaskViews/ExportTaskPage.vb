@@ -1682,7 +1682,7 @@ Partial Public Class ExportTaskPage
                 settings.GetUpdateItems().Fields = MessageText.ckw()
                 dialog.FilePageReader = settings.GetUpdateItems()
                 dialog.CountsRowsItself = True
-                dialog.sACVt = True
+                dialog.UpdatesItems = True
                 dialog.xphEZZ = True
                 ' The owner window comes from a late-bound CallByName that reads the member named
                 ' ckx() on the section's View.
@@ -1698,7 +1698,7 @@ Partial Public Class ExportTaskPage
                 settings.GetUpdateItems().Fields = MessageText.ckw()
                 dialog.FilePageReader = settings.GetUpdateItems()
                 dialog.CountsRowsItself = True
-                dialog.sACVt = True
+                dialog.UpdatesItems = True
                 dialog.xphEZZ = False
                 dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
 
@@ -1715,7 +1715,7 @@ Partial Public Class ExportTaskPage
                     settings.Lookup.SheetName = settings.Lookup.MetadataSheet
                     dialog.FilePageReader = settings.Lookup
                     dialog.CountsRowsItself = True
-                    dialog.sACVt = False
+                    dialog.UpdatesItems = False
                     dialog.xphEZZ = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
@@ -1732,7 +1732,7 @@ Partial Public Class ExportTaskPage
                     settings.Lookup.SheetName = settings.BatchOptions.BatchSheetName
                     dialog.FilePageReader = settings.Lookup
                     dialog.CountsRowsItself = True
-                    dialog.sACVt = False
+                    dialog.UpdatesItems = False
                     dialog.xphEZZ = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
