@@ -13,7 +13,7 @@
 '   column kinds of the library settings: 0 reused, 2 partly reused, as the built viewer reads them);
 ' - ValueFormatter (project import) = 027's TextUtilities.FilterQuoter, a row filter's quoted value;
 ' - c.LookupDialog: the built data file viewer DataFileViewerDialog (FilePageReader = DataFilePageReader, CountsRowsItself =
-'   PrepareRowCountByItself, UpdatesItems = UpdateItemsMode, xphEZZ = IsUpdateMode, as the built viewer sets them);
+'   PrepareRowCountByItself, UpdatesItems = UpdateItemsMode, InUpdateMode = IsUpdateMode, as the built viewer sets them);
 ' - ExportTaskViews.IRowWriter: the row writers' contract (the built viewer's private IActivityHandler, other member names), and
 '   the grid writer's Open (= the built GridViewLoadHandler.OnPrepare: lock painting, clear rows, size columns);
 ' - ListUpdaterEngine.TaskRunnerCore: the runner whose data sets the loaders read (023's ListUpdaterEngine/TaskRunnerCore*.cs, out of the build, is
@@ -252,7 +252,7 @@ Namespace c
             End Set
         End Property
 
-        Public Property xphEZZ As Boolean
+        Public Property InUpdateMode As Boolean
             Get
                 Return IsUpdateMode
             End Get

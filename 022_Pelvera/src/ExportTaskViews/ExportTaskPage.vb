@@ -1683,7 +1683,7 @@ Partial Public Class ExportTaskPage
                 dialog.FilePageReader = settings.GetUpdateItems()
                 dialog.CountsRowsItself = True
                 dialog.UpdatesItems = True
-                dialog.xphEZZ = True
+                dialog.InUpdateMode = True
                 ' The owner window comes from a late-bound CallByName that reads the member named
                 ' ckx() on the section's View.
                 dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
@@ -1699,7 +1699,7 @@ Partial Public Class ExportTaskPage
                 dialog.FilePageReader = settings.GetUpdateItems()
                 dialog.CountsRowsItself = True
                 dialog.UpdatesItems = True
-                dialog.xphEZZ = False
+                dialog.InUpdateMode = False
                 dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
 
             ElseIf e.Url.AbsolutePath = MessageText.clb() OrElse e.Url.AbsolutePath = MessageText.clc() Then
@@ -1716,7 +1716,7 @@ Partial Public Class ExportTaskPage
                     dialog.FilePageReader = settings.Lookup
                     dialog.CountsRowsItself = True
                     dialog.UpdatesItems = False
-                    dialog.xphEZZ = True
+                    dialog.InUpdateMode = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
                     MessageBox.Show(String.Format(MessageText.cld(), settings.Lookup.MetadataFile), MessageText.cle(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1733,7 +1733,7 @@ Partial Public Class ExportTaskPage
                     dialog.FilePageReader = settings.Lookup
                     dialog.CountsRowsItself = True
                     dialog.UpdatesItems = False
-                    dialog.xphEZZ = True
+                    dialog.InUpdateMode = True
                     dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
                     MessageBox.Show(String.Format(MessageText.cld(), settings.BatchOptions.BatchFileName), MessageText.clh(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
