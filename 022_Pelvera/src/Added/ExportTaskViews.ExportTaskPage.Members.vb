@@ -278,7 +278,7 @@ Namespace ListUpdaterEngine
             Return ListItemProcessCountSet
         End Function
 
-        Public Function BWhso() As Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings
+        Public Function GetTaskLibrarySettings() As Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings
             Return LibrarySettingsSet
         End Function
     End Class

@@ -425,7 +425,7 @@ Partial Public Class ExportTaskPage
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
                 If IO.File.Exists(settingsFile) Then
-                    taskData.BWhso().ReadXml(settingsFile)
+                    taskData.GetTaskLibrarySettings().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
                 LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
@@ -466,8 +466,8 @@ Partial Public Class ExportTaskPage
                     End If
                 End If
 
-                If Not (taskData.BWhso() Is Nothing) Then
-                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.BWhso().Library
+                If Not (taskData.GetTaskLibrarySettings() Is Nothing) Then
+                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.GetTaskLibrarySettings().Library
                     Dim libraryIndex As Int32 = 0
 
                     Dim libraryCount As Int32 = libraries.Rows.Count
@@ -689,7 +689,7 @@ Partial Public Class ExportTaskPage
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
                 If IO.File.Exists(settingsFile) Then
-                    taskData.BWhso().ReadXml(settingsFile)
+                    taskData.GetTaskLibrarySettings().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
                 LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
@@ -747,15 +747,15 @@ Partial Public Class ExportTaskPage
                     End If
                 End If
 
-                If Not (taskData.BWhso() Is Nothing) Then
-                    Dim pairs As LibrarySettings.ExportLibraryPairDataTable = taskData.BWhso().ExportLibraryPair
+                If Not (taskData.GetTaskLibrarySettings() Is Nothing) Then
+                    Dim pairs As LibrarySettings.ExportLibraryPairDataTable = taskData.GetTaskLibrarySettings().ExportLibraryPair
                     Dim pairIndex As Int32 = 0
                     Dim pairCount As Int32 = pairs.Rows.Count
-                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.BWhso().Library
-                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.BWhso().ContentType
-                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.BWhso().LibraryColumn
-                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.BWhso().AssociatedField
-                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.BWhso().ExternalContentType
+                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.GetTaskLibrarySettings().Library
+                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.GetTaskLibrarySettings().ContentType
+                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.GetTaskLibrarySettings().LibraryColumn
+                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.GetTaskLibrarySettings().AssociatedField
+                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.GetTaskLibrarySettings().ExternalContentType
                     Dim pairNumber As Int32 = 1
                     ' The pairs header is written only when at least one pair exists.
                     If pairCount > 0 Then
@@ -1333,7 +1333,7 @@ Partial Public Class ExportTaskPage
                 End If
                 Dim settingsFile As String = ActivityLogPath & MessageText.cls()
                 If IO.File.Exists(settingsFile) Then
-                    taskData.BWhso().ReadXml(settingsFile)
+                    taskData.GetTaskLibrarySettings().ReadXml(settingsFile)
                 End If
             Catch ex As Exception
                 LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.clt(), ex.Message)
@@ -1356,14 +1356,14 @@ Partial Public Class ExportTaskPage
                     End If
                 End If
 
-                If Not (taskData.BWhso() Is Nothing) Then
+                If Not (taskData.GetTaskLibrarySettings() Is Nothing) Then
 
                     Dim libraryIndex As Int32 = 0
-                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.BWhso().Library
-                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.BWhso().ContentType
-                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.BWhso().LibraryColumn
-                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.BWhso().AssociatedField
-                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.BWhso().ExternalContentType
+                    Dim libraries As LibrarySettings.LibraryDataTable = taskData.GetTaskLibrarySettings().Library
+                    Dim contentTypes As LibrarySettings.ContentTypeDataTable = taskData.GetTaskLibrarySettings().ContentType
+                    Dim libraryColumns As LibrarySettings.LibraryColumnDataTable = taskData.GetTaskLibrarySettings().LibraryColumn
+                    Dim associatedFields As LibrarySettings.AssociatedFieldDataTable = taskData.GetTaskLibrarySettings().AssociatedField
+                    Dim externalTypes As LibrarySettings.ExternalContentTypeDataTable = taskData.GetTaskLibrarySettings().ExternalContentType
 
                     Dim libraryCount As Int32 = libraries.Rows.Count
                     Dim libraryNumber As Int32 = 1

@@ -39,7 +39,7 @@ Namespace ActivityLogExport
 
                     'Reads the XML data to the Library Settings Dataset Instance
                     If System.IO.File.Exists(librarySettingsDocumentFilePath) = True Then
-                        spContext.BWhso().ReadXml(librarySettingsDocumentFilePath)
+                        spContext.GetTaskLibrarySettings().ReadXml(librarySettingsDocumentFilePath)
                     End If
                     If System.IO.File.Exists(projectSettingsFilePath) Then
                         spContext.ProjectSettingsData().ReadXml(projectSettingsFilePath)
@@ -126,15 +126,15 @@ Namespace ActivityLogExport
                     End If
 
 
-                    If spContext.BWhso() IsNot Nothing Then
-                        Dim exportLibraryPairDt As ExportLibraryPairDataTable = spContext.BWhso().ExportLibraryPair
+                    If spContext.GetTaskLibrarySettings() IsNot Nothing Then
+                        Dim exportLibraryPairDt As ExportLibraryPairDataTable = spContext.GetTaskLibrarySettings().ExportLibraryPair
                         Dim libPairsCount As Integer = 0
                         Dim noOfLibPairs As Integer = exportLibraryPairDt.Rows.Count
-                        Dim libraryDt As LibrarySettings.LibraryDataTable = spContext.BWhso().Library
-                        Dim listConTypeDt As ContentTypeDataTable = spContext.BWhso().ContentType
-                        Dim libColumnDt As LibraryColumnDataTable = spContext.BWhso().LibraryColumn
-                        Dim fieldDataTable As AssociatedFieldDataTable = spContext.BWhso().AssociatedField
-                        Dim libournalDt As ExternalContentTypeDataTable = spContext.BWhso().ExternalContentType
+                        Dim libraryDt As LibrarySettings.LibraryDataTable = spContext.GetTaskLibrarySettings().Library
+                        Dim listConTypeDt As ContentTypeDataTable = spContext.GetTaskLibrarySettings().ContentType
+                        Dim libColumnDt As LibraryColumnDataTable = spContext.GetTaskLibrarySettings().LibraryColumn
+                        Dim fieldDataTable As AssociatedFieldDataTable = spContext.GetTaskLibrarySettings().AssociatedField
+                        Dim libournalDt As ExternalContentTypeDataTable = spContext.GetTaskLibrarySettings().ExternalContentType
                         Dim recordExportid As Integer
                         Dim dstnlibrary As String
                         Dim srclibraryrow As LibraryRow

@@ -470,7 +470,7 @@ Namespace ActivityLogExport
             Return _librarySettings
         End Function
 
-        Public Function BWhso() As Pelvera.XPlica.Exporting.Schema.LibrarySettings
+        Public Function GetTaskLibrarySettings() As Pelvera.XPlica.Exporting.Schema.LibrarySettings
             Return _librarySettings
         End Function
 
