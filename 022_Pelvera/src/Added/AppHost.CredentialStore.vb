@@ -120,7 +120,7 @@ Namespace AppHost
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 
-        Public Shared Function rUPwU(ByVal profileName As String, ByVal password As String) As Boolean
+        Public Shared Function AddStoredProfile(ByVal profileName As String, ByVal password As String) As Boolean
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 

@@ -178,7 +178,7 @@ Partial Friend Class CredentialsPage
                         If AppHost.CredentialStore.ProfileExists(userName) Then
                             AppHost.CredentialStore.UpdateProfilePassword(userName, password)
                         Else
-                            AppHost.CredentialStore.rUPwU(userName, password)
+                            AppHost.CredentialStore.AddStoredProfile(userName, password)
                         End If
                     End If
                     Me.siteSettings.SourceSite.SaveCredential = True
@@ -227,7 +227,7 @@ Partial Friend Class CredentialsPage
                         If AppHost.CredentialStore.ProfileExists(userName) Then
                             AppHost.CredentialStore.UpdateProfilePassword(userName, password)
                         Else
-                            AppHost.CredentialStore.rUPwU(userName, password)
+                            AppHost.CredentialStore.AddStoredProfile(userName, password)
                         End If
                     End If
                     Me.siteSettings.DestinationSite.SaveCredential = True
