@@ -5,7 +5,7 @@
 ' - AppHost.CredentialStore: the stored accounts (Added/AppHost.CredentialStore.vb, shared with 039's pages);
 '   AppHost.CredentialNameHelper: DOMAIN\account split (027's CredentialLookup.SplitUserName)
 '   and the help file's folder (027's ApplicationHost.AppDirectories.HelpDirectory);
-' - c.CredentialBrowserDialog: the stored accounts dialog that the page's "..." button opens, as the run-as dialog
+' - PageDialogs.CredentialBrowserDialog: the stored accounts dialog that the page's "..." button opens, as the run-as dialog
 '   (CredentialDialogs/CredentialsForm) opens it: 039's ProfileManagerDialog;
 ' - ReportingFramework.MessageCaption: the warning's caption, a string-table member (its own name as placeholder).
 Imports System.Net
@@ -53,7 +53,7 @@ Namespace AppHost
 
 End Namespace
 
-Namespace c
+Namespace PageDialogs
 
     Friend Class CredentialBrowserDialog
         Inherits ProfileManagerDialog

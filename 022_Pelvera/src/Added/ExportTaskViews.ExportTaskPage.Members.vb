@@ -12,7 +12,7 @@
 '   Contracts.ConnectionStringBuilder (an activity log's OLE DB connection string) and SourceType (the content type and
 '   column kinds of the library settings: 0 reused, 2 partly reused, as the built viewer reads them);
 ' - ValueFormatter (project import) = 027's TextUtilities.FilterQuoter, a row filter's quoted value;
-' - c.LookupDialog: the built data file viewer DataFileViewerDialog (FilePageReader = DataFilePageReader, CountsRowsItself =
+' - PageDialogs.LookupDialog: the built data file viewer DataFileViewerDialog (FilePageReader = DataFilePageReader, CountsRowsItself =
 '   PrepareRowCountByItself, UpdatesItems = UpdateItemsMode, InUpdateMode = IsUpdateMode, as the built viewer sets them);
 ' - ExportTaskViews.IRowWriter: the row writers' contract (the built viewer's private IActivityHandler, other member names), and
 '   the grid writer's Open (= the built GridViewLoadHandler.OnPrepare: lock painting, clear rows, size columns);
@@ -219,7 +219,7 @@ Namespace ResultGridSupport
 
 End Namespace
 
-Namespace c
+Namespace PageDialogs
 
     ''' <summary>The data file viewer, under the names the results page sets.</summary>
     Public Class LookupDialog

@@ -12,8 +12,8 @@
 ' - ExportTaskViews.RuleEditorDialog = UpdateConditionsDialog, ExportTaskViews.MetadataDetailsDialog =
 '   MetadataOptionsDialog (BdcRecordLookup's RuleEditorForm/MetadataUpdateForm are the same dialogs again), on the
 '   032 list and web that the page's remote list wraps;
-' - c.BrowseDialog: the site browser (a plain form: the connected web's lists, the chosen list's fields; OK sets the
-'   task's target library); c.CredentialsDialog: 032's CredentialDialog with the save-password choice;
+' - PageDialogs.BrowseDialog: the site browser (a plain form: the connected web's lists, the chosen list's fields; OK sets the
+'   task's target library); PageDialogs.CredentialsDialog: 032's CredentialDialog with the save-password choice;
 ' - AppHost.WindowRedrawLock = 027's Contracts.GridHelper; Logging.LogHost.GetErrorLogWriter = the error log writer;
 ' - string tables ExportTaskViews.ap and MessageText's members: placeholders (their own names).
 Imports System.Net
@@ -236,7 +236,7 @@ Namespace ExportTaskViews
 
 End Namespace
 
-Namespace c
+Namespace PageDialogs
 
     ''' <summary>
     ''' The destination page's site browser: the connected web (ConnectedSite) and its lists in a tree, the chosen list's fields

@@ -1672,7 +1672,7 @@ Partial Public Class ExportTaskPage
             If e.Url.AbsolutePath = MessageText.cks() OrElse e.Url.AbsolutePath = MessageText.ckt() Then
 
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 ' Settings are loaded from ActivityLogPath & cku(), the same file LoadReport hands
                 ' to TaskReportPage.
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
@@ -1690,7 +1690,7 @@ Partial Public Class ExportTaskPage
 
             ElseIf e.Url.AbsolutePath = MessageText.cky() OrElse e.Url.AbsolutePath = MessageText.ckz() Then
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
                 settings.SetPaginate(True)
@@ -1704,7 +1704,7 @@ Partial Public Class ExportTaskPage
 
             ElseIf e.Url.AbsolutePath = MessageText.clb() OrElse e.Url.AbsolutePath = MessageText.clc() Then
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
                 settings.SetPaginate(True)
@@ -1723,7 +1723,7 @@ Partial Public Class ExportTaskPage
                 End If
             ElseIf e.Url.AbsolutePath = MessageText.clf() OrElse e.Url.AbsolutePath = MessageText.clg() Then
                 e.Cancel = True
-                Dim dialog As New c.LookupDialog
+                Dim dialog As New PageDialogs.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
                 settings.SetPaginate(True)
                 ' Same as above for the batch file, with its own warning caption.

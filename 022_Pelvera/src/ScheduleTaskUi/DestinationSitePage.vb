@@ -13,7 +13,7 @@ Public Class DestinationSitePage
     Dim loadedSite As __n9571a7e38acef1757c493517.ConnectedSiteInfo
     Dim siteUrl As String
     Dim targetList As __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
-    Dim browseDialog As New c.BrowseDialog
+    Dim browseDialog As New PageDialogs.BrowseDialog
     Dim userName As String
     Dim listNameValue As String
     Private WithEvents taskRunner As New WizardViews.BackgroundTaskRunner(False)
@@ -759,9 +759,9 @@ Public Class DestinationSitePage
 
     Private Function PromptCredentials() As Boolean
         Dim result As Boolean = False
-        Dim credentialsDialog As c.CredentialsDialog
+        Dim credentialsDialog As PageDialogs.CredentialsDialog
         Try
-            credentialsDialog = New c.CredentialsDialog
+            credentialsDialog = New PageDialogs.CredentialsDialog
             ' The dialog is prefilled with the Windows user in current-user mode, or with the
             ' saved name and save-password choice otherwise.
             If Me.settings.DestinationSite.UserContextType = 0 Then

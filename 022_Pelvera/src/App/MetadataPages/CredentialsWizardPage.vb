@@ -244,7 +244,7 @@ Partial Public Class CredentialsWizardPage
     End Sub
 
     Private Sub UserSelectButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles UserSelectButton.Click
-        Using frmCredentials As New c.CredentialBrowserDialog
+        Using frmCredentials As New PageDialogs.CredentialBrowserDialog
             frmCredentials.ShowDialog(Me)
         End Using
         ' Reloads the names after the dialog closes so changes made there show up.

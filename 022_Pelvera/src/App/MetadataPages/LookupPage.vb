@@ -142,7 +142,7 @@ Partial Public Class LookupPage
         End Try
     End Sub
     Private Sub PreviewButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewButton.Click
-        Dim pvf As New c.LookupDialog
+        Dim pvf As New PageDialogs.LookupDialog
         ' These values are written into the task settings before the dialog opens and stay there
         ' after it closes. The file name is lower-cased, as in TaskRunner_DoWork.
         taskSettings.Lookup.FileName = FilePathBox.Text.ToLower
@@ -699,7 +699,7 @@ Partial Public Class LookupPage
     End Sub
 
     Private Sub OnFillInSettings(ByVal sender As Object, ByVal e As System.EventArgs)
-        Using settingsDialog As New c.FillInSettingsDialog(taskSettings.Metadata.AllowFillInSettings)
+        Using settingsDialog As New PageDialogs.FillInSettingsDialog(taskSettings.Metadata.AllowFillInSettings)
             If settingsDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 taskSettings.Metadata.AllowFillInSettings = settingsDialog.drn
                 IsDirty = True

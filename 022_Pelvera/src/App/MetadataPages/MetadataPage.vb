@@ -151,7 +151,7 @@ Partial Public Class MetadataPage
     End Sub
 
     Private Sub PreviewButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviewButton.Click
-        Dim previewDialog As New c.LookupDialog
+        Dim previewDialog As New PageDialogs.LookupDialog
         m_Task.Lookup.FileName = FilePathTextBox.Text.ToLower
         m_Task.Lookup.SheetName = Me.SheetComboBox.Text.ToString
         previewDialog.RequiredRowCount = TotalProcessCount
@@ -844,7 +844,7 @@ Partial Public Class MetadataPage
 
     Private Sub FillInSettingsButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FillInSettingsButton.Click
         ' The dialog is disposed by Using. Settings change only when the user confirms with OK.
-        Using settingsDialog As New c.FillInSettingsDialog(m_Task.Metadata.AllowFillInSettings)
+        Using settingsDialog As New PageDialogs.FillInSettingsDialog(m_Task.Metadata.AllowFillInSettings)
             If settingsDialog.ShowDialog() = DialogResult.OK Then
                 m_Task.Metadata.AllowFillInSettings = settingsDialog.SelectedSettings
                 IsDirty = True
