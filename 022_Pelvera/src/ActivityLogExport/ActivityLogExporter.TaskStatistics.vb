@@ -78,11 +78,11 @@ Namespace ActivityLogExport
                         Dim ii As Integer = o.Rows.Count
                         Dim g As Integer = 0
                         If (ii > 0) Then
-                            For Each q1 As LibraryRow In o.Rows
+                            For Each settingsLibrary As LibraryRow In o.Rows
                                 ' Picks the statistics rows whose list matches this library's
                                 ' name. A library can match several rows, and their values are
                                 ' summed.
-                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(q1.Name))
+                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
                                 Dim a As Integer = 0
                                 Dim u As Integer = 0
                                 Dim z As Integer = 0
