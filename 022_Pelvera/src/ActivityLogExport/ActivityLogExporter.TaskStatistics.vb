@@ -96,22 +96,22 @@ Namespace ActivityLogExport
                                 Dim ae As Integer = 0
                                 Dim ag As Integer = 0
                                 Dim ac As Double = 0
-                                For Each y As ListProcessStatisticsRow In t
+                                For Each statRow As ListProcessStatisticsRow In t
                                     ' A typed row throws if a column holds DBNull. The sums
                                     ' already added from that row stay counted, and the rest of
                                     ' that row is skipped.
                                     Try
-                                        a += y.TotalFolders
-                                        u += y.TotalFiles
-                                        z += y.TotalFileVersions
-                                        bh += y.TotalErrors
-                                        bk += y.FoldersCreated
-                                        ad += y.FoldersDeleted
-                                        ab += y.FilesExported
-                                        ai += y.FileVersionsExported
-                                        af += y.FilesIgnored
-                                        ae += y.FilesCreated
-                                        ag += y.FilesDeleted
+                                        a += statRow.TotalFolders
+                                        u += statRow.TotalFiles
+                                        z += statRow.TotalFileVersions
+                                        bh += statRow.TotalErrors
+                                        bk += statRow.FoldersCreated
+                                        ad += statRow.FoldersDeleted
+                                        ab += statRow.FilesExported
+                                        ai += statRow.FileVersionsExported
+                                        af += statRow.FilesIgnored
+                                        ae += statRow.FilesCreated
+                                        ag += statRow.FilesDeleted
                                     Catch x As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ResourceStrings.cru, x.Message)
                                     End Try
