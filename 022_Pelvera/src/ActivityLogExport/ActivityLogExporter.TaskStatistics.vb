@@ -112,8 +112,8 @@ Namespace ActivityLogExport
                                         af += statRow.FilesIgnored
                                         ae += statRow.FilesCreated
                                         ag += statRow.FilesDeleted
-                                    Catch x As Exception
-                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ResourceStrings.cru, x.Message)
+                                    Catch statError As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ResourceStrings.cru, statError.Message)
                                     End Try
                                 Next
 
