@@ -84,7 +84,7 @@ Namespace ActivityLogExport
                                 ' summed.
                                 Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
                                 Dim a As Integer = 0
-                                Dim u As Integer = 0
+                                Dim libraryFiles As Integer = 0
                                 Dim z As Integer = 0
                                 Dim bl As Double = 0
                                 Dim bh As Integer = 0
@@ -102,7 +102,7 @@ Namespace ActivityLogExport
                                     ' that row is skipped.
                                     Try
                                         a += statRow.TotalFolders
-                                        u += statRow.TotalFiles
+                                        libraryFiles += statRow.TotalFiles
                                         z += statRow.TotalFileVersions
                                         bh += statRow.TotalErrors
                                         bk += statRow.FoldersCreated
@@ -122,7 +122,7 @@ Namespace ActivityLogExport
                                 If (t.Length > 0) Then
                                     q += 1
                                     sd += a
-                                    b += u
+                                    b += libraryFiles
                                     bn += z
                                     n += bl
                                     bb += bk
