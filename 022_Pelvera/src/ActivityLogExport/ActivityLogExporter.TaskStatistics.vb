@@ -85,7 +85,7 @@ Namespace ActivityLogExport
                                 Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
                                 Dim a As Integer = 0
                                 Dim libraryFiles As Integer = 0
-                                Dim z As Integer = 0
+                                Dim libraryVersions As Integer = 0
                                 Dim bl As Double = 0
                                 Dim bh As Integer = 0
                                 Dim bk As Integer = 0
@@ -103,7 +103,7 @@ Namespace ActivityLogExport
                                     Try
                                         a += statRow.TotalFolders
                                         libraryFiles += statRow.TotalFiles
-                                        z += statRow.TotalFileVersions
+                                        libraryVersions += statRow.TotalFileVersions
                                         bh += statRow.TotalErrors
                                         bk += statRow.FoldersCreated
                                         ad += statRow.FoldersDeleted
@@ -123,7 +123,7 @@ Namespace ActivityLogExport
                                     q += 1
                                     sd += a
                                     b += libraryFiles
-                                    bn += z
+                                    bn += libraryVersions
                                     n += bl
                                     bb += bk
                                     bg += ad
