@@ -86,7 +86,7 @@ Namespace ActivityLogExport
                                 Dim a As Integer = 0
                                 Dim libraryFiles As Integer = 0
                                 Dim libraryVersions As Integer = 0
-                                Dim bl As Double = 0
+                                Dim librarySize As Double = 0
                                 Dim bh As Integer = 0
                                 Dim bk As Integer = 0
                                 Dim ad As Integer = 0
@@ -124,7 +124,7 @@ Namespace ActivityLogExport
                                     sd += a
                                     b += libraryFiles
                                     bn += libraryVersions
-                                    n += bl
+                                    n += librarySize
                                     bb += bk
                                     bg += ad
                                     ' The exported total counts both exported and created files.
