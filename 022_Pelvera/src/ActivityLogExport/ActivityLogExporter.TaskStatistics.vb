@@ -87,7 +87,7 @@ Namespace ActivityLogExport
                                 Dim libraryFiles As Integer = 0
                                 Dim libraryVersions As Integer = 0
                                 Dim librarySize As Double = 0
-                                Dim bh As Integer = 0
+                                Dim libraryErrors As Integer = 0
                                 Dim bk As Integer = 0
                                 Dim ad As Integer = 0
                                 Dim ab As Integer = 0
@@ -104,7 +104,7 @@ Namespace ActivityLogExport
                                         a += statRow.TotalFolders
                                         libraryFiles += statRow.TotalFiles
                                         libraryVersions += statRow.TotalFileVersions
-                                        bh += statRow.TotalErrors
+                                        libraryErrors += statRow.TotalErrors
                                         bk += statRow.FoldersCreated
                                         ad += statRow.FoldersDeleted
                                         ab += statRow.FilesExported
@@ -133,7 +133,7 @@ Namespace ActivityLogExport
                                     ba += ag
                                     br += ai
                                     bc += af
-                                    be += bh
+                                    be += libraryErrors
                                 End If
                             Next
                             Dim aw As String = CStr(n) & ResourceStrings.crv
