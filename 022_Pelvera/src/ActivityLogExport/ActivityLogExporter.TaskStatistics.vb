@@ -88,7 +88,7 @@ Namespace ActivityLogExport
                                 Dim libraryVersions As Integer = 0
                                 Dim librarySize As Double = 0
                                 Dim libraryErrors As Integer = 0
-                                Dim bk As Integer = 0
+                                Dim libraryCreatedFolders As Integer = 0
                                 Dim ad As Integer = 0
                                 Dim ab As Integer = 0
                                 Dim ai As Integer = 0
@@ -105,7 +105,7 @@ Namespace ActivityLogExport
                                         libraryFiles += statRow.TotalFiles
                                         libraryVersions += statRow.TotalFileVersions
                                         libraryErrors += statRow.TotalErrors
-                                        bk += statRow.FoldersCreated
+                                        libraryCreatedFolders += statRow.FoldersCreated
                                         ad += statRow.FoldersDeleted
                                         ab += statRow.FilesExported
                                         ai += statRow.FileVersionsExported
@@ -125,7 +125,7 @@ Namespace ActivityLogExport
                                     b += libraryFiles
                                     bn += libraryVersions
                                     n += librarySize
-                                    bb += bk
+                                    bb += libraryCreatedFolders
                                     bg += ad
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
