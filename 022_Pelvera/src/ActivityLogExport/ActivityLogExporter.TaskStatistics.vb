@@ -89,7 +89,7 @@ Namespace ActivityLogExport
                                 Dim librarySize As Double = 0
                                 Dim libraryErrors As Integer = 0
                                 Dim libraryCreatedFolders As Integer = 0
-                                Dim ad As Integer = 0
+                                Dim libraryDeletedFolders As Integer = 0
                                 Dim ab As Integer = 0
                                 Dim ai As Integer = 0
                                 Dim af As Integer = 0
@@ -106,7 +106,7 @@ Namespace ActivityLogExport
                                         libraryVersions += statRow.TotalFileVersions
                                         libraryErrors += statRow.TotalErrors
                                         libraryCreatedFolders += statRow.FoldersCreated
-                                        ad += statRow.FoldersDeleted
+                                        libraryDeletedFolders += statRow.FoldersDeleted
                                         ab += statRow.FilesExported
                                         ai += statRow.FileVersionsExported
                                         af += statRow.FilesIgnored
@@ -126,7 +126,7 @@ Namespace ActivityLogExport
                                     bn += libraryVersions
                                     n += librarySize
                                     bb += libraryCreatedFolders
-                                    bg += ad
+                                    bg += libraryDeletedFolders
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
                                     bj += ab + ae
