@@ -90,7 +90,7 @@ Namespace ActivityLogExport
                                 Dim libraryErrors As Integer = 0
                                 Dim libraryCreatedFolders As Integer = 0
                                 Dim libraryDeletedFolders As Integer = 0
-                                Dim ab As Integer = 0
+                                Dim libraryExportedFiles As Integer = 0
                                 Dim ai As Integer = 0
                                 Dim af As Integer = 0
                                 Dim ae As Integer = 0
@@ -107,7 +107,7 @@ Namespace ActivityLogExport
                                         libraryErrors += statRow.TotalErrors
                                         libraryCreatedFolders += statRow.FoldersCreated
                                         libraryDeletedFolders += statRow.FoldersDeleted
-                                        ab += statRow.FilesExported
+                                        libraryExportedFiles += statRow.FilesExported
                                         ai += statRow.FileVersionsExported
                                         af += statRow.FilesIgnored
                                         ae += statRow.FilesCreated
@@ -129,7 +129,7 @@ Namespace ActivityLogExport
                                     bg += libraryDeletedFolders
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
-                                    bj += ab + ae
+                                    bj += libraryExportedFiles + ae
                                     ba += ag
                                     br += ai
                                     bc += af
