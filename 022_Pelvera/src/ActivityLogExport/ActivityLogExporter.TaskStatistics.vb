@@ -91,7 +91,7 @@ Namespace ActivityLogExport
                                 Dim libraryCreatedFolders As Integer = 0
                                 Dim libraryDeletedFolders As Integer = 0
                                 Dim libraryExportedFiles As Integer = 0
-                                Dim ai As Integer = 0
+                                Dim libraryExportedVersions As Integer = 0
                                 Dim af As Integer = 0
                                 Dim ae As Integer = 0
                                 Dim ag As Integer = 0
@@ -108,7 +108,7 @@ Namespace ActivityLogExport
                                         libraryCreatedFolders += statRow.FoldersCreated
                                         libraryDeletedFolders += statRow.FoldersDeleted
                                         libraryExportedFiles += statRow.FilesExported
-                                        ai += statRow.FileVersionsExported
+                                        libraryExportedVersions += statRow.FileVersionsExported
                                         af += statRow.FilesIgnored
                                         ae += statRow.FilesCreated
                                         ag += statRow.FilesDeleted
@@ -131,7 +131,7 @@ Namespace ActivityLogExport
                                     ' For example, 5 exported plus 2 created gives 7.
                                     bj += libraryExportedFiles + ae
                                     ba += ag
-                                    br += ai
+                                    br += libraryExportedVersions
                                     bc += af
                                     be += libraryErrors
                                 End If
