@@ -92,7 +92,7 @@ Namespace ActivityLogExport
                                 Dim libraryDeletedFolders As Integer = 0
                                 Dim libraryExportedFiles As Integer = 0
                                 Dim libraryExportedVersions As Integer = 0
-                                Dim af As Integer = 0
+                                Dim libraryIgnoredFiles As Integer = 0
                                 Dim ae As Integer = 0
                                 Dim ag As Integer = 0
                                 Dim ac As Double = 0
@@ -109,7 +109,7 @@ Namespace ActivityLogExport
                                         libraryDeletedFolders += statRow.FoldersDeleted
                                         libraryExportedFiles += statRow.FilesExported
                                         libraryExportedVersions += statRow.FileVersionsExported
-                                        af += statRow.FilesIgnored
+                                        libraryIgnoredFiles += statRow.FilesIgnored
                                         ae += statRow.FilesCreated
                                         ag += statRow.FilesDeleted
                                     Catch statError As Exception
@@ -132,7 +132,7 @@ Namespace ActivityLogExport
                                     bj += libraryExportedFiles + ae
                                     ba += ag
                                     br += libraryExportedVersions
-                                    bc += af
+                                    bc += libraryIgnoredFiles
                                     be += libraryErrors
                                 End If
                             Next
