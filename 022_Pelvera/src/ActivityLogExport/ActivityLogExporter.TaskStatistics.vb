@@ -93,7 +93,7 @@ Namespace ActivityLogExport
                                 Dim libraryExportedFiles As Integer = 0
                                 Dim libraryExportedVersions As Integer = 0
                                 Dim libraryIgnoredFiles As Integer = 0
-                                Dim ae As Integer = 0
+                                Dim libraryCreatedFiles As Integer = 0
                                 Dim ag As Integer = 0
                                 Dim ac As Double = 0
                                 For Each statRow As ListProcessStatisticsRow In t
@@ -110,7 +110,7 @@ Namespace ActivityLogExport
                                         libraryExportedFiles += statRow.FilesExported
                                         libraryExportedVersions += statRow.FileVersionsExported
                                         libraryIgnoredFiles += statRow.FilesIgnored
-                                        ae += statRow.FilesCreated
+                                        libraryCreatedFiles += statRow.FilesCreated
                                         ag += statRow.FilesDeleted
                                     Catch statError As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ResourceStrings.cru, statError.Message)
@@ -129,7 +129,7 @@ Namespace ActivityLogExport
                                     bg += libraryDeletedFolders
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
-                                    bj += libraryExportedFiles + ae
+                                    bj += libraryExportedFiles + libraryCreatedFiles
                                     ba += ag
                                     br += libraryExportedVersions
                                     bc += libraryIgnoredFiles
