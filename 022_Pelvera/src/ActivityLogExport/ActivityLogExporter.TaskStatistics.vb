@@ -94,7 +94,7 @@ Namespace ActivityLogExport
                                 Dim libraryExportedVersions As Integer = 0
                                 Dim libraryIgnoredFiles As Integer = 0
                                 Dim libraryCreatedFiles As Integer = 0
-                                Dim ag As Integer = 0
+                                Dim libraryDeletedFiles As Integer = 0
                                 Dim ac As Double = 0
                                 For Each statRow As ListProcessStatisticsRow In t
                                     ' A typed row throws if a column holds DBNull. The sums
@@ -111,7 +111,7 @@ Namespace ActivityLogExport
                                         libraryExportedVersions += statRow.FileVersionsExported
                                         libraryIgnoredFiles += statRow.FilesIgnored
                                         libraryCreatedFiles += statRow.FilesCreated
-                                        ag += statRow.FilesDeleted
+                                        libraryDeletedFiles += statRow.FilesDeleted
                                     Catch statError As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ResourceStrings.cru, statError.Message)
                                     End Try
@@ -130,7 +130,7 @@ Namespace ActivityLogExport
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
                                     bj += libraryExportedFiles + libraryCreatedFiles
-                                    ba += ag
+                                    ba += libraryDeletedFiles
                                     br += libraryExportedVersions
                                     bc += libraryIgnoredFiles
                                     be += libraryErrors
