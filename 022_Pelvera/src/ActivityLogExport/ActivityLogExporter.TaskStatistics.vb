@@ -162,8 +162,8 @@ Namespace ActivityLogExport
                             ' This second pass selects and sums each library again instead of
                             ' reusing the first pass's values. Any change to the summing must be
                             ' made in both loops.
-                            For Each y As LibraryRow In o.Rows
-                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(y.Name))
+                            For Each sectionLibrary As LibraryRow In o.Rows
+                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
                                 Dim x As Integer = 0
                                 Dim a As Integer = 0
                                 Dim ab As Integer = 0
@@ -201,7 +201,7 @@ Namespace ActivityLogExport
                                     If (t.Length > 0) Then
                                         Dim u As DataRow = t(0)
                                         x += 1
-                                        e.AddRow(New Object() {ResourceStrings.csg, y(ResourceStrings.bqs)}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
@@ -226,7 +226,7 @@ Namespace ActivityLogExport
                                     If (t.Length > 0) Then
                                         Dim u As DataRow = t(0)
                                         x += 1
-                                        e.AddRow(New Object() {ResourceStrings.csg, y(ResourceStrings.bqs)}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csn, af}, False, False, False, "")
