@@ -177,18 +177,18 @@ Namespace ActivityLogExport
                                 Dim al As Integer = 0
                                 Dim ak As Integer = 0
                                 Dim ac As Double = 0
-                                For Each ac1 As ListProcessStatisticsRow In t
+                                For Each sectionStat As ListProcessStatisticsRow In t
                                     Try
-                                        a += ac1.TotalFolders
-                                        ab += ac1.TotalFiles
-                                        ad += ac1.TotalFileVersions
-                                        ae += ac1.TotalErrors
-                                        af += ac1.FoldersCreated
-                                        ag += ac1.FilesExported
-                                        ak += ac1.FilesIgnored
-                                        ai += ac1.FilesCreated
-                                        aj += ac1.FilesDeleted
-                                        al += ac1.FoldersDeleted
+                                        a += sectionStat.TotalFolders
+                                        ab += sectionStat.TotalFiles
+                                        ad += sectionStat.TotalFileVersions
+                                        ae += sectionStat.TotalErrors
+                                        af += sectionStat.FoldersCreated
+                                        ag += sectionStat.FilesExported
+                                        ak += sectionStat.FilesIgnored
+                                        ai += sectionStat.FilesCreated
+                                        aj += sectionStat.FilesDeleted
+                                        al += sectionStat.FoldersDeleted
                                     Catch q1 As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.csf, ResourceStrings.cru, q1.Message)
                                     End Try
