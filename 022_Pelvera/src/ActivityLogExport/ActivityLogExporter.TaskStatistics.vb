@@ -189,8 +189,8 @@ Namespace ActivityLogExport
                                         ai += sectionStat.FilesCreated
                                         aj += sectionStat.FilesDeleted
                                         al += sectionStat.FoldersDeleted
-                                    Catch q1 As Exception
-                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.csf, ResourceStrings.cru, q1.Message)
+                                    Catch sectionError As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.csf, ResourceStrings.cru, sectionError.Message)
                                     End Try
                                 Next
 
