@@ -164,7 +164,7 @@ Namespace ActivityLogExport
                             ' made in both loops.
                             For Each sectionLibrary As LibraryRow In o.Rows
                                 Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
-                                Dim x As Integer = 0
+                                Dim sectionCount As Integer = 0
                                 Dim a As Integer = 0
                                 Dim ab As Integer = 0
                                 Dim ad As Integer = 0
@@ -200,7 +200,7 @@ Namespace ActivityLogExport
                                 If TaskType = ResourceStrings.cha Then
                                     If (t.Length > 0) Then
                                         Dim u As DataRow = t(0)
-                                        x += 1
+                                        sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
@@ -225,7 +225,7 @@ Namespace ActivityLogExport
                                 Else
                                     If (t.Length > 0) Then
                                         Dim u As DataRow = t(0)
-                                        x += 1
+                                        sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
