@@ -199,7 +199,7 @@ Namespace ActivityLogExport
                                 ' first and shows ignored files (csq) before errors (csr).
                                 If TaskType = ResourceStrings.cha Then
                                     If (t.Length > 0) Then
-                                        Dim u As DataRow = t(0)
+                                        Dim firstRow As DataRow = t(0)
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
@@ -224,7 +224,7 @@ Namespace ActivityLogExport
                                     UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(g / ii * 100))
                                 Else
                                     If (t.Length > 0) Then
-                                        Dim u As DataRow = t(0)
+                                        Dim firstRow As DataRow = t(0)
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
