@@ -166,7 +166,7 @@ Namespace ActivityLogExport
                                 Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
                                 Dim sectionCount As Integer = 0
                                 Dim a As Integer = 0
-                                Dim ab As Integer = 0
+                                Dim sectionFiles As Integer = 0
                                 Dim ad As Integer = 0
                                 Dim ae As Integer = 0
                                 Dim af As Integer = 0
@@ -180,7 +180,7 @@ Namespace ActivityLogExport
                                 For Each sectionStat As ListProcessStatisticsRow In t
                                     Try
                                         a += sectionStat.TotalFolders
-                                        ab += sectionStat.TotalFiles
+                                        sectionFiles += sectionStat.TotalFiles
                                         ad += sectionStat.TotalFileVersions
                                         ae += sectionStat.TotalErrors
                                         af += sectionStat.FoldersCreated
@@ -203,7 +203,7 @@ Namespace ActivityLogExport
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
                                         ' As in the summary, this adds exported and created files
                                         ' together.
@@ -228,7 +228,7 @@ Namespace ActivityLogExport
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csn, af}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csk, ag + ai}, False, False, False, "")
