@@ -167,7 +167,7 @@ Namespace ActivityLogExport
                                 Dim sectionCount As Integer = 0
                                 Dim a As Integer = 0
                                 Dim sectionFiles As Integer = 0
-                                Dim ad As Integer = 0
+                                Dim sectionVersions As Integer = 0
                                 Dim ae As Integer = 0
                                 Dim af As Integer = 0
                                 Dim ag As Integer = 0
@@ -181,7 +181,7 @@ Namespace ActivityLogExport
                                     Try
                                         a += sectionStat.TotalFolders
                                         sectionFiles += sectionStat.TotalFiles
-                                        ad += sectionStat.TotalFileVersions
+                                        sectionVersions += sectionStat.TotalFileVersions
                                         ae += sectionStat.TotalErrors
                                         af += sectionStat.FoldersCreated
                                         ag += sectionStat.FilesExported
