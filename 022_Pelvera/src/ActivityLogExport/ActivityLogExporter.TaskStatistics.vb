@@ -168,7 +168,7 @@ Namespace ActivityLogExport
                                 Dim a As Integer = 0
                                 Dim sectionFiles As Integer = 0
                                 Dim sectionVersions As Integer = 0
-                                Dim ae As Integer = 0
+                                Dim sectionErrors As Integer = 0
                                 Dim af As Integer = 0
                                 Dim ag As Integer = 0
                                 Dim ah As Integer = 0
@@ -182,7 +182,7 @@ Namespace ActivityLogExport
                                         a += sectionStat.TotalFolders
                                         sectionFiles += sectionStat.TotalFiles
                                         sectionVersions += sectionStat.TotalFileVersions
-                                        ae += sectionStat.TotalErrors
+                                        sectionErrors += sectionStat.TotalErrors
                                         af += sectionStat.FoldersCreated
                                         ag += sectionStat.FilesExported
                                         ak += sectionStat.FilesIgnored
@@ -213,7 +213,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csn, af}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csp, ae}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csp, sectionErrors}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csc, ak}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                     End If
@@ -235,7 +235,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csq, ak}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csr, ae}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csr, sectionErrors}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                     End If
                                     ' This step is identical to the cha branch, so both layouts
