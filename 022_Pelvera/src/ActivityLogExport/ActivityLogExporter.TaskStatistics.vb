@@ -169,7 +169,7 @@ Namespace ActivityLogExport
                                 Dim sectionFiles As Integer = 0
                                 Dim sectionVersions As Integer = 0
                                 Dim sectionErrors As Integer = 0
-                                Dim af As Integer = 0
+                                Dim sectionCreatedFolders As Integer = 0
                                 Dim ag As Integer = 0
                                 Dim ah As Integer = 0
                                 Dim ai As Integer = 0
@@ -183,7 +183,7 @@ Namespace ActivityLogExport
                                         sectionFiles += sectionStat.TotalFiles
                                         sectionVersions += sectionStat.TotalFileVersions
                                         sectionErrors += sectionStat.TotalErrors
-                                        af += sectionStat.FoldersCreated
+                                        sectionCreatedFolders += sectionStat.FoldersCreated
                                         ag += sectionStat.FilesExported
                                         ak += sectionStat.FilesIgnored
                                         ai += sectionStat.FilesCreated
@@ -210,7 +210,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csk, ag + ai}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
-                                        e.AddRow(New Object() {ResourceStrings.csn, af}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csp, sectionErrors}, False, False, False, "")
@@ -229,7 +229,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csn, af}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csk, ag + ai}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
