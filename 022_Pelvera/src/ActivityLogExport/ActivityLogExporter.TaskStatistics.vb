@@ -170,7 +170,7 @@ Namespace ActivityLogExport
                                 Dim sectionVersions As Integer = 0
                                 Dim sectionErrors As Integer = 0
                                 Dim sectionCreatedFolders As Integer = 0
-                                Dim ag As Integer = 0
+                                Dim sectionExportedFiles As Integer = 0
                                 Dim ah As Integer = 0
                                 Dim ai As Integer = 0
                                 Dim aj As Integer = 0
@@ -184,7 +184,7 @@ Namespace ActivityLogExport
                                         sectionVersions += sectionStat.TotalFileVersions
                                         sectionErrors += sectionStat.TotalErrors
                                         sectionCreatedFolders += sectionStat.FoldersCreated
-                                        ag += sectionStat.FilesExported
+                                        sectionExportedFiles += sectionStat.FilesExported
                                         ak += sectionStat.FilesIgnored
                                         ai += sectionStat.FilesCreated
                                         aj += sectionStat.FilesDeleted
@@ -207,7 +207,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
                                         ' As in the summary, this adds exported and created files
                                         ' together.
-                                        e.AddRow(New Object() {ResourceStrings.csk, ag + ai}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + ai}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
@@ -231,7 +231,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csk, ag + ai}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + ai}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csq, ak}, False, False, False, "")
