@@ -172,7 +172,7 @@ Namespace ActivityLogExport
                                 Dim sectionCreatedFolders As Integer = 0
                                 Dim sectionExportedFiles As Integer = 0
                                 Dim ah As Integer = 0
-                                Dim ai As Integer = 0
+                                Dim sectionCreatedFiles As Integer = 0
                                 Dim aj As Integer = 0
                                 Dim al As Integer = 0
                                 Dim ak As Integer = 0
@@ -186,7 +186,7 @@ Namespace ActivityLogExport
                                         sectionCreatedFolders += sectionStat.FoldersCreated
                                         sectionExportedFiles += sectionStat.FilesExported
                                         ak += sectionStat.FilesIgnored
-                                        ai += sectionStat.FilesCreated
+                                        sectionCreatedFiles += sectionStat.FilesCreated
                                         aj += sectionStat.FilesDeleted
                                         al += sectionStat.FoldersDeleted
                                     Catch sectionError As Exception
@@ -207,7 +207,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
                                         ' As in the summary, this adds exported and created files
                                         ' together.
-                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + ai}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
@@ -231,7 +231,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + ai}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csq, ak}, False, False, False, "")
