@@ -173,7 +173,7 @@ Namespace ActivityLogExport
                                 Dim sectionExportedFiles As Integer = 0
                                 Dim ah As Integer = 0
                                 Dim sectionCreatedFiles As Integer = 0
-                                Dim aj As Integer = 0
+                                Dim sectionDeletedFiles As Integer = 0
                                 Dim al As Integer = 0
                                 Dim ak As Integer = 0
                                 Dim ac As Double = 0
@@ -187,7 +187,7 @@ Namespace ActivityLogExport
                                         sectionExportedFiles += sectionStat.FilesExported
                                         ak += sectionStat.FilesIgnored
                                         sectionCreatedFiles += sectionStat.FilesCreated
-                                        aj += sectionStat.FilesDeleted
+                                        sectionDeletedFiles += sectionStat.FilesDeleted
                                         al += sectionStat.FoldersDeleted
                                     Catch sectionError As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.csf, ResourceStrings.cru, sectionError.Message)
@@ -208,7 +208,7 @@ Namespace ActivityLogExport
                                         ' As in the summary, this adds exported and created files
                                         ' together.
                                         e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
@@ -232,7 +232,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csq, ak}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csr, sectionErrors}, False, False, False, "")
