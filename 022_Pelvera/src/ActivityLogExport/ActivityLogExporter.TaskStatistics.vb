@@ -174,7 +174,7 @@ Namespace ActivityLogExport
                                 Dim ah As Integer = 0
                                 Dim sectionCreatedFiles As Integer = 0
                                 Dim sectionDeletedFiles As Integer = 0
-                                Dim al As Integer = 0
+                                Dim sectionDeletedFolders As Integer = 0
                                 Dim ak As Integer = 0
                                 Dim ac As Double = 0
                                 For Each sectionStat As ListProcessStatisticsRow In t
@@ -188,7 +188,7 @@ Namespace ActivityLogExport
                                         ak += sectionStat.FilesIgnored
                                         sectionCreatedFiles += sectionStat.FilesCreated
                                         sectionDeletedFiles += sectionStat.FilesDeleted
-                                        al += sectionStat.FoldersDeleted
+                                        sectionDeletedFolders += sectionStat.FoldersDeleted
                                     Catch sectionError As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.csf, ResourceStrings.cru, sectionError.Message)
                                     End Try
@@ -211,7 +211,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csp, sectionErrors}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csc, ak}, False, False, False, "")
@@ -230,7 +230,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
