@@ -175,7 +175,7 @@ Namespace ActivityLogExport
                                 Dim sectionCreatedFiles As Integer = 0
                                 Dim sectionDeletedFiles As Integer = 0
                                 Dim sectionDeletedFolders As Integer = 0
-                                Dim ak As Integer = 0
+                                Dim sectionIgnoredFiles As Integer = 0
                                 Dim ac As Double = 0
                                 For Each sectionStat As ListProcessStatisticsRow In t
                                     Try
@@ -185,7 +185,7 @@ Namespace ActivityLogExport
                                         sectionErrors += sectionStat.TotalErrors
                                         sectionCreatedFolders += sectionStat.FoldersCreated
                                         sectionExportedFiles += sectionStat.FilesExported
-                                        ak += sectionStat.FilesIgnored
+                                        sectionIgnoredFiles += sectionStat.FilesIgnored
                                         sectionCreatedFiles += sectionStat.FilesCreated
                                         sectionDeletedFiles += sectionStat.FilesDeleted
                                         sectionDeletedFolders += sectionStat.FoldersDeleted
@@ -214,7 +214,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csp, sectionErrors}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csc, ak}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csc, sectionIgnoredFiles}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                     End If
                                     ' g counts every library, including those with no statistics,
@@ -234,7 +234,7 @@ Namespace ActivityLogExport
                                         e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csq, ak}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csq, sectionIgnoredFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csr, sectionErrors}, False, False, False, "")
                                         e.AddRow(New Object() {"", ""}, False, False, False, "")
                                     End If
