@@ -83,7 +83,7 @@ Namespace ActivityLogExport
                                 ' name. A library can match several rows, and their values are
                                 ' summed.
                                 Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
-                                Dim a As Integer = 0
+                                Dim libraryFolders As Integer = 0
                                 Dim libraryFiles As Integer = 0
                                 Dim libraryVersions As Integer = 0
                                 Dim librarySize As Double = 0
@@ -101,7 +101,7 @@ Namespace ActivityLogExport
                                     ' already added from that row stay counted, and the rest of
                                     ' that row is skipped.
                                     Try
-                                        a += statRow.TotalFolders
+                                        libraryFolders += statRow.TotalFolders
                                         libraryFiles += statRow.TotalFiles
                                         libraryVersions += statRow.TotalFileVersions
                                         libraryErrors += statRow.TotalErrors
@@ -121,7 +121,7 @@ Namespace ActivityLogExport
                                 ' and the overall totals.
                                 If (t.Length > 0) Then
                                     q += 1
-                                    sd += a
+                                    sd += libraryFolders
                                     b += libraryFiles
                                     bn += libraryVersions
                                     n += librarySize
@@ -165,7 +165,7 @@ Namespace ActivityLogExport
                             For Each sectionLibrary As LibraryRow In o.Rows
                                 Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
                                 Dim sectionCount As Integer = 0
-                                Dim a As Integer = 0
+                                Dim libraryFolders As Integer = 0
                                 Dim sectionFiles As Integer = 0
                                 Dim sectionVersions As Integer = 0
                                 Dim sectionErrors As Integer = 0
@@ -179,7 +179,7 @@ Namespace ActivityLogExport
                                 Dim ac As Double = 0
                                 For Each sectionStat As ListProcessStatisticsRow In t
                                     Try
-                                        a += sectionStat.TotalFolders
+                                        libraryFolders += sectionStat.TotalFolders
                                         sectionFiles += sectionStat.TotalFiles
                                         sectionVersions += sectionStat.TotalFileVersions
                                         sectionErrors += sectionStat.TotalErrors
@@ -202,7 +202,7 @@ Namespace ActivityLogExport
                                         Dim firstRow As DataRow = t(0)
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
                                         ' As in the summary, this adds exported and created files
@@ -227,7 +227,7 @@ Namespace ActivityLogExport
                                         Dim firstRow As DataRow = t(0)
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
