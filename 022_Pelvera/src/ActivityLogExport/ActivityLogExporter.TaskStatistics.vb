@@ -82,7 +82,7 @@ Namespace ActivityLogExport
                                 ' Picks the statistics rows whose list matches this library's
                                 ' name. A library can match several rows, and their values are
                                 ' summed.
-                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
+                                Dim libraryRows As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
                                 Dim libraryFolders As Integer = 0
                                 Dim libraryFiles As Integer = 0
                                 Dim libraryVersions As Integer = 0
@@ -96,7 +96,7 @@ Namespace ActivityLogExport
                                 Dim libraryCreatedFiles As Integer = 0
                                 Dim libraryDeletedFiles As Integer = 0
                                 Dim ac As Double = 0
-                                For Each statRow As ListProcessStatisticsRow In t
+                                For Each statRow As ListProcessStatisticsRow In libraryRows
                                     ' A typed row throws if a column holds DBNull. The sums
                                     ' already added from that row stay counted, and the rest of
                                     ' that row is skipped.
@@ -119,7 +119,7 @@ Namespace ActivityLogExport
 
                                 ' Only libraries with at least one statistics row count toward q
                                 ' and the overall totals.
-                                If (t.Length > 0) Then
+                                If (libraryRows.Length > 0) Then
                                     q += 1
                                     sd += libraryFolders
                                     b += libraryFiles
@@ -163,7 +163,7 @@ Namespace ActivityLogExport
                             ' reusing the first pass's values. Any change to the summing must be
                             ' made in both loops.
                             For Each sectionLibrary As LibraryRow In o.Rows
-                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
+                                Dim libraryRows As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
                                 Dim sectionCount As Integer = 0
                                 Dim libraryFolders As Integer = 0
                                 Dim sectionFiles As Integer = 0
@@ -177,7 +177,7 @@ Namespace ActivityLogExport
                                 Dim sectionDeletedFolders As Integer = 0
                                 Dim sectionIgnoredFiles As Integer = 0
                                 Dim ac As Double = 0
-                                For Each sectionStat As ListProcessStatisticsRow In t
+                                For Each sectionStat As ListProcessStatisticsRow In libraryRows
                                     Try
                                         libraryFolders += sectionStat.TotalFolders
                                         sectionFiles += sectionStat.TotalFiles
@@ -198,8 +198,8 @@ Namespace ActivityLogExport
                                 ' before the folder section. The other layout lists folder rows
                                 ' first and shows ignored files (csq) before errors (csr).
                                 If TaskType = ResourceStrings.cha Then
-                                    If (t.Length > 0) Then
-                                        Dim firstRow As DataRow = t(0)
+                                    If (libraryRows.Length > 0) Then
+                                        Dim firstRow As DataRow = libraryRows(0)
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
@@ -223,8 +223,8 @@ Namespace ActivityLogExport
                                     g += 1
                                     UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(g / ii * 100))
                                 Else
-                                    If (t.Length > 0) Then
-                                        Dim firstRow As DataRow = t(0)
+                                    If (libraryRows.Length > 0) Then
+                                        Dim firstRow As DataRow = libraryRows(0)
                                         sectionCount += 1
                                         e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
                                         e.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
