@@ -12,11 +12,11 @@ Namespace ActivityLogExport
         ''' an overall summary, then one section per library. The writer's OnEnd always runs, even
         ''' after a failure.
         ''' </summary>
-        Private Sub RunExport(ByVal e As ReportWriter)
+        Private Sub RunExport(ByVal pageWriter As ReportWriter)
             Dim bo As SharePointSession = Nothing
             Dim i As Boolean = False
             Try
-                e.OnPrepare()
+                pageWriter.OnPrepare()
                 Dim w As String = Nothing
                 Dim p As String = Nothing
                 Try
@@ -42,7 +42,7 @@ Namespace ActivityLogExport
                     ' A load failure is logged and also written into the report as a row, and the
                     ' report is still built from whatever was read.
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ex.Message)
-                    e.AddRow(New Object() {ex.Message}, True, False, False, "")
+                    pageWriter.AddRow(New Object() {ex.Message}, True, False, False, "")
                 End Try
                 If (i) Then
                     Dim l As ListProcessStatisticsDataTable = bo.Current.ListProcessStatistics
@@ -143,20 +143,20 @@ Namespace ActivityLogExport
                             If (h <= 0) Then
                                 h = q
                             End If
-                            e.AddRow(New Object() {ResourceStrings.crw}, True, False, False, "")
+                            pageWriter.AddRow(New Object() {ResourceStrings.crw}, True, False, False, "")
                             ' The overall summary is written only for the К task type. Other types
                             ' go straight to the per-library sections.
                             If (TaskType = ResourceStrings.К) Then
-                                e.AddRow(New Object() {ResourceStrings.crx, q}, False, False, False, "")
-                                e.AddRow(New Object() {ResourceStrings.cry, bb}, False, False, False, "")
-                                e.AddRow(New Object() {ResourceStrings.crz, bg}, False, False, False, "")
-                                e.AddRow(New Object() {ResourceStrings.csa, bj}, False, False, False, "")
-                                e.AddRow(New Object() {ResourceStrings.csb, ba}, False, False, False, "")
-                                e.AddRow(New Object() {ResourceStrings.csc, bc}, False, False, False, "")
-                                e.AddRow(New Object() {ResourceStrings.csd, be}, False, False, False, "")
-                                e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.crx, q}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.cry, bb}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.crz, bg}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csa, bj}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csb, ba}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csc, bc}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csd, be}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
                                 If (ii > 0) Then
-                                    e.AddRow(New Object() {ResourceStrings.cse}, True, False, False, "")
+                                    pageWriter.AddRow(New Object() {ResourceStrings.cse}, True, False, False, "")
                                 End If
                             End If
                             ' This second pass selects and sums each library again instead of
@@ -201,62 +201,62 @@ Namespace ActivityLogExport
                                     If (libraryRows.Length > 0) Then
                                         Dim firstRow As DataRow = libraryRows(0)
                                         sectionCount += 1
-                                        e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
                                         ' As in the summary, this adds exported and created files
                                         ' together.
-                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
-                                        e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csp, sectionErrors}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csc, sectionIgnoredFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csp, sectionErrors}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csc, sectionIgnoredFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
                                     End If
                                     ' g counts every library, including those with no statistics,
                                     ' so progress reaches 100 at the last one. With 3 libraries it
                                     ' reports 33, 67 and 100.
                                     g += 1
-                                    UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(g / ii * 100))
+                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / ii * 100))
                                 Else
                                     If (libraryRows.Length > 0) Then
                                         Dim firstRow As DataRow = libraryRows(0)
                                         sectionCount += 1
-                                        e.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csq, sectionIgnoredFiles}, False, False, False, "")
-                                        e.AddRow(New Object() {ResourceStrings.csr, sectionErrors}, False, False, False, "")
-                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csg, sectionLibrary(ResourceStrings.bqs)}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csh, libraryFolders}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csi, sectionFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csn, sectionCreatedFolders}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.cso, sectionDeletedFolders}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csk, sectionExportedFiles + sectionCreatedFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csl, sectionDeletedFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csq, sectionIgnoredFiles}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {ResourceStrings.csr, sectionErrors}, False, False, False, "")
+                                        pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
                                     End If
                                     ' This step is identical to the cha branch, so both layouts
                                     ' advance progress the same way.
                                     g += 1
-                                    UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(g / ii * 100))
+                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / ii * 100))
                                 End If
                             Next
                         Else
                             ' A settings file with no libraries gives the same cqr row as a
                             ' missing activity log.
-                            e.AddRow(New Object() {ResourceStrings.cqr}, False, False, False, "")
+                            pageWriter.AddRow(New Object() {ResourceStrings.cqr}, False, False, False, "")
                         End If
                     End If
                 Else
-                    e.AddRow(New Object() {ResourceStrings.cqr}, False, False, False, "")
+                    pageWriter.AddRow(New Object() {ResourceStrings.cqr}, False, False, False, "")
                 End If
                 ' The page is ended and progress set to 100 even when only the cqr row was
                 ' written.
-                e.OnEndPage()
-                UpdateHost.OnProcessStatusUpdate(e.ProcessText, 100)
+                pageWriter.OnEndPage()
+                UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, 100)
                 Return
             Catch ex As Exception
                 ' An unexpected failure skips OnEndPage, but the Finally block still calls OnEnd.
@@ -264,7 +264,7 @@ Namespace ActivityLogExport
                 Return
             Finally
                 bo = Nothing
-                e.OnEnd()
+                pageWriter.OnEnd()
             End Try
         End Sub
 
