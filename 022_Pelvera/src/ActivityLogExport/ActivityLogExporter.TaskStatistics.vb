@@ -13,7 +13,7 @@ Namespace ActivityLogExport
         ''' after a failure.
         ''' </summary>
         Private Sub RunExport(ByVal pageWriter As ReportWriter)
-            Dim bo As SharePointSession = Nothing
+            Dim taskSession As SharePointSession = Nothing
             Dim i As Boolean = False
             Try
                 pageWriter.OnPrepare()
@@ -22,12 +22,12 @@ Namespace ActivityLogExport
                 Try
                     ' In the code shown, the session is used only to hold the two datasets read
                     ' below, so it is built with empty credentials.
-                    bo = New SharePointSession("", "", Nothing, CType(4, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode))
+                    taskSession = New SharePointSession("", "", Nothing, CType(4, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode))
                     w = ActivityLogPath & ResourceStrings.crq
                     ' A missing activity log is not an error: i stays False and the report holds
                     ' only the cqr row.
                     If IO.File.Exists(w) Then
-                        bo.Current.ReadXml(w)
+                        taskSession.Current.ReadXml(w)
                         ' This is set only after ReadXml returns. A log that fails to parse also
                         ' leads to the cqr row.
                         i = True
@@ -36,7 +36,7 @@ Namespace ActivityLogExport
                     ' report again falls back to the cqr row.
                     p = ActivityLogPath & ResourceStrings.crr
                     If (IO.File.Exists(p)) Then
-                        bo.TaskSettings.ReadXml(p)
+                        taskSession.TaskSettings.ReadXml(p)
                     End If
                 Catch ex As Exception
                     ' A load failure is logged and also written into the report as a row, and the
@@ -45,8 +45,8 @@ Namespace ActivityLogExport
                     pageWriter.AddRow(New Object() {ex.Message}, True, False, False, "")
                 End Try
                 If (i) Then
-                    Dim l As ListProcessStatisticsDataTable = bo.Current.ListProcessStatistics
-                    Dim d As TaskProcessDetailsDataTable = bo.Current.TaskProcessDetails
+                    Dim l As ListProcessStatisticsDataTable = taskSession.Current.ListProcessStatistics
+                    Dim d As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
                     Dim s As TaskProcessDetailsRow = Nothing
                     Dim sd As Integer = 0
                     Dim q As Integer = 0
@@ -71,8 +71,8 @@ Namespace ActivityLogExport
                             bm = s.TotalTaskErrorCount
                         End If
                     End If
-                    If (Not (bo.TaskSettings) Is Nothing) Then
-                        Dim o As LibraryDataTable = bo.TaskSettings.Library
+                    If (Not (taskSession.TaskSettings) Is Nothing) Then
+                        Dim o As LibraryDataTable = taskSession.TaskSettings.Library
                         ' ii is the divisor for progress. It is used only inside the ii > 0
                         ' branch, so it is never zero there.
                         Dim ii As Integer = o.Rows.Count
@@ -263,7 +263,7 @@ Namespace ActivityLogExport
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ex.Message)
                 Return
             Finally
-                bo = Nothing
+                taskSession = Nothing
                 pageWriter.OnEnd()
             End Try
         End Sub
