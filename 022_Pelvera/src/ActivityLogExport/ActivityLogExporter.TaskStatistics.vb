@@ -14,7 +14,7 @@ Namespace ActivityLogExport
         ''' </summary>
         Private Sub RunExport(ByVal pageWriter As ReportWriter)
             Dim taskSession As SharePointSession = Nothing
-            Dim i As Boolean = False
+            Dim hasResult As Boolean = False
             Try
                 pageWriter.OnPrepare()
                 Dim w As String = Nothing
@@ -24,13 +24,13 @@ Namespace ActivityLogExport
                     ' below, so it is built with empty credentials.
                     taskSession = New SharePointSession("", "", Nothing, CType(4, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode))
                     w = ActivityLogPath & ResourceStrings.crq
-                    ' A missing activity log is not an error: i stays False and the report holds
+                    ' A missing activity log is not an error: hasResult stays False and the report holds
                     ' only the cqr row.
                     If IO.File.Exists(w) Then
                         taskSession.Current.ReadXml(w)
                         ' This is set only after ReadXml returns. A log that fails to parse also
                         ' leads to the cqr row.
-                        i = True
+                        hasResult = True
                     End If
                     ' If the settings file is missing, TaskSettings keeps no libraries, so the
                     ' report again falls back to the cqr row.
@@ -44,7 +44,7 @@ Namespace ActivityLogExport
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ex.Message)
                     pageWriter.AddRow(New Object() {ex.Message}, True, False, False, "")
                 End Try
-                If (i) Then
+                If (hasResult) Then
                     Dim l As ListProcessStatisticsDataTable = taskSession.Current.ListProcessStatistics
                     Dim d As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
                     Dim s As TaskProcessDetailsRow = Nothing
