@@ -17,17 +17,17 @@ Namespace ActivityLogExport
             Dim hasResult As Boolean = False
             Try
                 pageWriter.OnPrepare()
-                Dim w As String = Nothing
+                Dim resultFile As String = Nothing
                 Dim p As String = Nothing
                 Try
                     ' In the code shown, the session is used only to hold the two datasets read
                     ' below, so it is built with empty credentials.
                     taskSession = New SharePointSession("", "", Nothing, CType(4, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode))
-                    w = ActivityLogPath & ResourceStrings.crq
+                    resultFile = ActivityLogPath & ResourceStrings.crq
                     ' A missing activity log is not an error: hasResult stays False and the report holds
                     ' only the cqr row.
-                    If IO.File.Exists(w) Then
-                        taskSession.Current.ReadXml(w)
+                    If IO.File.Exists(resultFile) Then
+                        taskSession.Current.ReadXml(resultFile)
                         ' This is set only after ReadXml returns. A log that fails to parse also
                         ' leads to the cqr row.
                         hasResult = True
