@@ -18,7 +18,7 @@ Namespace ActivityLogExport
             Try
                 pageWriter.OnPrepare()
                 Dim resultFile As String = Nothing
-                Dim p As String = Nothing
+                Dim settingsFile As String = Nothing
                 Try
                     ' In the code shown, the session is used only to hold the two datasets read
                     ' below, so it is built with empty credentials.
@@ -34,9 +34,9 @@ Namespace ActivityLogExport
                     End If
                     ' If the settings file is missing, TaskSettings keeps no libraries, so the
                     ' report again falls back to the cqr row.
-                    p = ActivityLogPath & ResourceStrings.crr
-                    If (IO.File.Exists(p)) Then
-                        taskSession.TaskSettings.ReadXml(p)
+                    settingsFile = ActivityLogPath & ResourceStrings.crr
+                    If (IO.File.Exists(settingsFile)) Then
+                        taskSession.TaskSettings.ReadXml(settingsFile)
                     End If
                 Catch ex As Exception
                     ' A load failure is logged and also written into the report as a row, and the
