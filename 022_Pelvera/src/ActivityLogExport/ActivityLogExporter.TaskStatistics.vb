@@ -45,7 +45,7 @@ Namespace ActivityLogExport
                     pageWriter.AddRow(New Object() {ex.Message}, True, False, False, "")
                 End Try
                 If (hasResult) Then
-                    Dim l As ListProcessStatisticsDataTable = taskSession.Current.ListProcessStatistics
+                    Dim statisticsTable As ListProcessStatisticsDataTable = taskSession.Current.ListProcessStatistics
                     Dim d As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
                     Dim s As TaskProcessDetailsRow = Nothing
                     Dim sd As Integer = 0
@@ -82,7 +82,7 @@ Namespace ActivityLogExport
                                 ' Picks the statistics rows whose list matches this library's
                                 ' name. A library can match several rows, and their values are
                                 ' summed.
-                                Dim libraryRows As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
+                                Dim libraryRows As DataRow() = statisticsTable.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(settingsLibrary.Name))
                                 Dim libraryFolders As Integer = 0
                                 Dim libraryFiles As Integer = 0
                                 Dim libraryVersions As Integer = 0
@@ -163,7 +163,7 @@ Namespace ActivityLogExport
                             ' reusing the first pass's values. Any change to the summing must be
                             ' made in both loops.
                             For Each sectionLibrary As LibraryRow In o.Rows
-                                Dim libraryRows As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
+                                Dim libraryRows As DataRow() = statisticsTable.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
                                 Dim sectionCount As Integer = 0
                                 Dim libraryFolders As Integer = 0
                                 Dim sectionFiles As Integer = 0
