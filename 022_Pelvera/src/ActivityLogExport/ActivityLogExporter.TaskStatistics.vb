@@ -46,7 +46,7 @@ Namespace ActivityLogExport
                 End Try
                 If (hasResult) Then
                     Dim statisticsTable As ListProcessStatisticsDataTable = taskSession.Current.ListProcessStatistics
-                    Dim d As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
+                    Dim detailsTable As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
                     Dim s As TaskProcessDetailsRow = Nothing
                     Dim sd As Integer = 0
                     Dim q As Integer = 0
@@ -65,8 +65,8 @@ Namespace ActivityLogExport
                     Dim m As Double = 0
                     ' The task-wide error count is taken only when there is exactly one details
                     ' row. With zero or several rows it stays 0.
-                    If (d.Rows.Count = 1) Then
-                        s = DirectCast(d.Rows(0), TaskProcessDetailsRow)
+                    If (detailsTable.Rows.Count = 1) Then
+                        s = DirectCast(detailsTable.Rows(0), TaskProcessDetailsRow)
                         If (Not (s Is Nothing)) Then
                             bm = s.TotalTaskErrorCount
                         End If
