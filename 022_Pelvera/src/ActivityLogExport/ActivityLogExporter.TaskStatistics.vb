@@ -47,7 +47,7 @@ Namespace ActivityLogExport
                 If (hasResult) Then
                     Dim statisticsTable As ListProcessStatisticsDataTable = taskSession.Current.ListProcessStatistics
                     Dim detailsTable As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
-                    Dim s As TaskProcessDetailsRow = Nothing
+                    Dim detailsRow As TaskProcessDetailsRow = Nothing
                     Dim sd As Integer = 0
                     Dim q As Integer = 0
                     Dim b As Integer = 0
@@ -66,9 +66,9 @@ Namespace ActivityLogExport
                     ' The task-wide error count is taken only when there is exactly one details
                     ' row. With zero or several rows it stays 0.
                     If (detailsTable.Rows.Count = 1) Then
-                        s = DirectCast(detailsTable.Rows(0), TaskProcessDetailsRow)
-                        If (Not (s Is Nothing)) Then
-                            bm = s.TotalTaskErrorCount
+                        detailsRow = DirectCast(detailsTable.Rows(0), TaskProcessDetailsRow)
+                        If (Not (detailsRow Is Nothing)) Then
+                            bm = detailsRow.TotalTaskErrorCount
                         End If
                     End If
                     If (Not (taskSession.TaskSettings) Is Nothing) Then
