@@ -48,7 +48,7 @@ Namespace ActivityLogExport
                     Dim statisticsTable As ListProcessStatisticsDataTable = taskSession.Current.ListProcessStatistics
                     Dim detailsTable As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
                     Dim detailsRow As TaskProcessDetailsRow = Nothing
-                    Dim sd As Integer = 0
+                    Dim allFolders As Integer = 0
                     Dim q As Integer = 0
                     Dim b As Integer = 0
                     Dim bn As Integer = 0
@@ -121,7 +121,7 @@ Namespace ActivityLogExport
                                 ' and the overall totals.
                                 If (libraryRows.Length > 0) Then
                                     q += 1
-                                    sd += libraryFolders
+                                    allFolders += libraryFolders
                                     b += libraryFiles
                                     bn += libraryVersions
                                     n += librarySize
