@@ -49,7 +49,7 @@ Namespace ActivityLogExport
                     Dim detailsTable As TaskProcessDetailsDataTable = taskSession.Current.TaskProcessDetails
                     Dim detailsRow As TaskProcessDetailsRow = Nothing
                     Dim allFolders As Integer = 0
-                    Dim q As Integer = 0
+                    Dim processedLibraries As Integer = 0
                     Dim b As Integer = 0
                     Dim bn As Integer = 0
                     Dim n As Double = 0
@@ -117,10 +117,10 @@ Namespace ActivityLogExport
                                     End Try
                                 Next
 
-                                ' Only libraries with at least one statistics row count toward q
+                                ' Only libraries with at least one statistics row count toward processedLibraries
                                 ' and the overall totals.
                                 If (libraryRows.Length > 0) Then
-                                    q += 1
+                                    processedLibraries += 1
                                     allFolders += libraryFolders
                                     b += libraryFiles
                                     bn += libraryVersions
@@ -139,15 +139,15 @@ Namespace ActivityLogExport
                             Dim aw As String = CStr(n) & ResourceStrings.crv
                             Dim at As String = CStr(m) & ResourceStrings.crv
 
-                            h = ii - q
+                            h = ii - processedLibraries
                             If (h <= 0) Then
-                                h = q
+                                h = processedLibraries
                             End If
                             pageWriter.AddRow(New Object() {ResourceStrings.crw}, True, False, False, "")
                             ' The overall summary is written only for the К task type. Other types
                             ' go straight to the per-library sections.
                             If (TaskType = ResourceStrings.К) Then
-                                pageWriter.AddRow(New Object() {ResourceStrings.crx, q}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.crx, processedLibraries}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.cry, bb}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.crz, bg}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csa, bj}, False, False, False, "")
