@@ -50,7 +50,7 @@ Namespace ActivityLogExport
                     Dim detailsRow As TaskProcessDetailsRow = Nothing
                     Dim allFolders As Integer = 0
                     Dim processedLibraries As Integer = 0
-                    Dim b As Integer = 0
+                    Dim allFiles As Integer = 0
                     Dim bn As Integer = 0
                     Dim n As Double = 0
                     Dim h As Integer = 0
@@ -122,7 +122,7 @@ Namespace ActivityLogExport
                                 If (libraryRows.Length > 0) Then
                                     processedLibraries += 1
                                     allFolders += libraryFolders
-                                    b += libraryFiles
+                                    allFiles += libraryFiles
                                     bn += libraryVersions
                                     n += librarySize
                                     bb += libraryCreatedFolders
