@@ -51,7 +51,7 @@ Namespace ActivityLogExport
                     Dim allFolders As Integer = 0
                     Dim processedLibraries As Integer = 0
                     Dim allFiles As Integer = 0
-                    Dim bn As Integer = 0
+                    Dim allVersions As Integer = 0
                     Dim n As Double = 0
                     Dim h As Integer = 0
                     Dim bm As Integer = 0
@@ -123,7 +123,7 @@ Namespace ActivityLogExport
                                     processedLibraries += 1
                                     allFolders += libraryFolders
                                     allFiles += libraryFiles
-                                    bn += libraryVersions
+                                    allVersions += libraryVersions
                                     n += librarySize
                                     bb += libraryCreatedFolders
                                     bg += libraryDeletedFolders
