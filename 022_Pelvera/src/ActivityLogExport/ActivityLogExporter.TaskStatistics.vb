@@ -52,7 +52,7 @@ Namespace ActivityLogExport
                     Dim processedLibraries As Integer = 0
                     Dim allFiles As Integer = 0
                     Dim allVersions As Integer = 0
-                    Dim n As Double = 0
+                    Dim allSize As Double = 0
                     Dim h As Integer = 0
                     Dim bm As Integer = 0
                     Dim bb As Integer = 0
@@ -124,7 +124,7 @@ Namespace ActivityLogExport
                                     allFolders += libraryFolders
                                     allFiles += libraryFiles
                                     allVersions += libraryVersions
-                                    n += librarySize
+                                    allSize += librarySize
                                     bb += libraryCreatedFolders
                                     bg += libraryDeletedFolders
                                     ' The exported total counts both exported and created files.
@@ -136,7 +136,7 @@ Namespace ActivityLogExport
                                     be += libraryErrors
                                 End If
                             Next
-                            Dim aw As String = CStr(n) & ResourceStrings.crv
+                            Dim aw As String = CStr(allSize) & ResourceStrings.crv
                             Dim at As String = CStr(m) & ResourceStrings.crv
 
                             h = ii - processedLibraries
