@@ -53,7 +53,7 @@ Namespace ActivityLogExport
                     Dim allFiles As Integer = 0
                     Dim allVersions As Integer = 0
                     Dim allSize As Double = 0
-                    Dim h As Integer = 0
+                    Dim remainingLibraries As Integer = 0
                     Dim bm As Integer = 0
                     Dim bb As Integer = 0
                     Dim bg As Integer = 0
@@ -139,9 +139,9 @@ Namespace ActivityLogExport
                             Dim aw As String = CStr(allSize) & ResourceStrings.crv
                             Dim at As String = CStr(m) & ResourceStrings.crv
 
-                            h = ii - processedLibraries
-                            If (h <= 0) Then
-                                h = processedLibraries
+                            remainingLibraries = ii - processedLibraries
+                            If (remainingLibraries <= 0) Then
+                                remainingLibraries = processedLibraries
                             End If
                             pageWriter.AddRow(New Object() {ResourceStrings.crw}, True, False, False, "")
                             ' The overall summary is written only for the К task type. Other types
