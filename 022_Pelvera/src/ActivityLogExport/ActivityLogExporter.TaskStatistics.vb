@@ -54,7 +54,7 @@ Namespace ActivityLogExport
                     Dim allVersions As Integer = 0
                     Dim allSize As Double = 0
                     Dim remainingLibraries As Integer = 0
-                    Dim bm As Integer = 0
+                    Dim taskErrors As Integer = 0
                     Dim bb As Integer = 0
                     Dim bg As Integer = 0
                     Dim bj As Integer = 0
@@ -68,7 +68,7 @@ Namespace ActivityLogExport
                     If (detailsTable.Rows.Count = 1) Then
                         detailsRow = DirectCast(detailsTable.Rows(0), TaskProcessDetailsRow)
                         If (Not (detailsRow Is Nothing)) Then
-                            bm = detailsRow.TotalTaskErrorCount
+                            taskErrors = detailsRow.TotalTaskErrorCount
                         End If
                     End If
                     If (Not (taskSession.TaskSettings) Is Nothing) Then
