@@ -55,7 +55,7 @@ Namespace ActivityLogExport
                     Dim allSize As Double = 0
                     Dim remainingLibraries As Integer = 0
                     Dim taskErrors As Integer = 0
-                    Dim bb As Integer = 0
+                    Dim allFoldersCreated As Integer = 0
                     Dim bg As Integer = 0
                     Dim bj As Integer = 0
                     Dim ba As Integer = 0
@@ -125,7 +125,7 @@ Namespace ActivityLogExport
                                     allFiles += libraryFiles
                                     allVersions += libraryVersions
                                     allSize += librarySize
-                                    bb += libraryCreatedFolders
+                                    allFoldersCreated += libraryCreatedFolders
                                     bg += libraryDeletedFolders
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
@@ -148,7 +148,7 @@ Namespace ActivityLogExport
                             ' go straight to the per-library sections.
                             If (TaskType = ResourceStrings.К) Then
                                 pageWriter.AddRow(New Object() {ResourceStrings.crx, processedLibraries}, False, False, False, "")
-                                pageWriter.AddRow(New Object() {ResourceStrings.cry, bb}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.cry, allFoldersCreated}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.crz, bg}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csa, bj}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csb, ba}, False, False, False, "")
