@@ -56,7 +56,7 @@ Namespace ActivityLogExport
                     Dim remainingLibraries As Integer = 0
                     Dim taskErrors As Integer = 0
                     Dim allFoldersCreated As Integer = 0
-                    Dim bg As Integer = 0
+                    Dim allFoldersDeleted As Integer = 0
                     Dim bj As Integer = 0
                     Dim ba As Integer = 0
                     Dim br As Integer = 0
@@ -126,7 +126,7 @@ Namespace ActivityLogExport
                                     allVersions += libraryVersions
                                     allSize += librarySize
                                     allFoldersCreated += libraryCreatedFolders
-                                    bg += libraryDeletedFolders
+                                    allFoldersDeleted += libraryDeletedFolders
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
                                     bj += libraryExportedFiles + libraryCreatedFiles
@@ -149,7 +149,7 @@ Namespace ActivityLogExport
                             If (TaskType = ResourceStrings.К) Then
                                 pageWriter.AddRow(New Object() {ResourceStrings.crx, processedLibraries}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.cry, allFoldersCreated}, False, False, False, "")
-                                pageWriter.AddRow(New Object() {ResourceStrings.crz, bg}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.crz, allFoldersDeleted}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csa, bj}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csb, ba}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csc, bc}, False, False, False, "")
