@@ -57,7 +57,7 @@ Namespace ActivityLogExport
                     Dim taskErrors As Integer = 0
                     Dim allFoldersCreated As Integer = 0
                     Dim allFoldersDeleted As Integer = 0
-                    Dim bj As Integer = 0
+                    Dim allFilesExported As Integer = 0
                     Dim ba As Integer = 0
                     Dim br As Integer = 0
                     Dim bc As Integer = 0
@@ -129,7 +129,7 @@ Namespace ActivityLogExport
                                     allFoldersDeleted += libraryDeletedFolders
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
-                                    bj += libraryExportedFiles + libraryCreatedFiles
+                                    allFilesExported += libraryExportedFiles + libraryCreatedFiles
                                     ba += libraryDeletedFiles
                                     br += libraryExportedVersions
                                     bc += libraryIgnoredFiles
@@ -150,7 +150,7 @@ Namespace ActivityLogExport
                                 pageWriter.AddRow(New Object() {ResourceStrings.crx, processedLibraries}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.cry, allFoldersCreated}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.crz, allFoldersDeleted}, False, False, False, "")
-                                pageWriter.AddRow(New Object() {ResourceStrings.csa, bj}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csa, allFilesExported}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csb, ba}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csc, bc}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csd, be}, False, False, False, "")
