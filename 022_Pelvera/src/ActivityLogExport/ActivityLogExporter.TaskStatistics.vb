@@ -58,7 +58,7 @@ Namespace ActivityLogExport
                     Dim allFoldersCreated As Integer = 0
                     Dim allFoldersDeleted As Integer = 0
                     Dim allFilesExported As Integer = 0
-                    Dim ba As Integer = 0
+                    Dim allFilesDeleted As Integer = 0
                     Dim br As Integer = 0
                     Dim bc As Integer = 0
                     Dim be As Integer = 0
@@ -130,7 +130,7 @@ Namespace ActivityLogExport
                                     ' The exported total counts both exported and created files.
                                     ' For example, 5 exported plus 2 created gives 7.
                                     allFilesExported += libraryExportedFiles + libraryCreatedFiles
-                                    ba += libraryDeletedFiles
+                                    allFilesDeleted += libraryDeletedFiles
                                     br += libraryExportedVersions
                                     bc += libraryIgnoredFiles
                                     be += libraryErrors
@@ -151,7 +151,7 @@ Namespace ActivityLogExport
                                 pageWriter.AddRow(New Object() {ResourceStrings.cry, allFoldersCreated}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.crz, allFoldersDeleted}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csa, allFilesExported}, False, False, False, "")
-                                pageWriter.AddRow(New Object() {ResourceStrings.csb, ba}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csb, allFilesDeleted}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csc, bc}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csd, be}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
