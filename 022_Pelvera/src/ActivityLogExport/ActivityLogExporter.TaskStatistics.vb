@@ -59,7 +59,7 @@ Namespace ActivityLogExport
                     Dim allFoldersDeleted As Integer = 0
                     Dim allFilesExported As Integer = 0
                     Dim allFilesDeleted As Integer = 0
-                    Dim br As Integer = 0
+                    Dim allVersionsExported As Integer = 0
                     Dim bc As Integer = 0
                     Dim be As Integer = 0
                     Dim m As Double = 0
@@ -131,7 +131,7 @@ Namespace ActivityLogExport
                                     ' For example, 5 exported plus 2 created gives 7.
                                     allFilesExported += libraryExportedFiles + libraryCreatedFiles
                                     allFilesDeleted += libraryDeletedFiles
-                                    br += libraryExportedVersions
+                                    allVersionsExported += libraryExportedVersions
                                     bc += libraryIgnoredFiles
                                     be += libraryErrors
                                 End If
