@@ -60,7 +60,7 @@ Namespace ActivityLogExport
                     Dim allFilesExported As Integer = 0
                     Dim allFilesDeleted As Integer = 0
                     Dim allVersionsExported As Integer = 0
-                    Dim bc As Integer = 0
+                    Dim allFilesIgnored As Integer = 0
                     Dim be As Integer = 0
                     Dim m As Double = 0
                     ' The task-wide error count is taken only when there is exactly one details
@@ -132,7 +132,7 @@ Namespace ActivityLogExport
                                     allFilesExported += libraryExportedFiles + libraryCreatedFiles
                                     allFilesDeleted += libraryDeletedFiles
                                     allVersionsExported += libraryExportedVersions
-                                    bc += libraryIgnoredFiles
+                                    allFilesIgnored += libraryIgnoredFiles
                                     be += libraryErrors
                                 End If
                             Next
@@ -152,7 +152,7 @@ Namespace ActivityLogExport
                                 pageWriter.AddRow(New Object() {ResourceStrings.crz, allFoldersDeleted}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csa, allFilesExported}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csb, allFilesDeleted}, False, False, False, "")
-                                pageWriter.AddRow(New Object() {ResourceStrings.csc, bc}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csc, allFilesIgnored}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csd, be}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
                                 If (ii > 0) Then
