@@ -61,7 +61,7 @@ Namespace ActivityLogExport
                     Dim allFilesDeleted As Integer = 0
                     Dim allVersionsExported As Integer = 0
                     Dim allFilesIgnored As Integer = 0
-                    Dim be As Integer = 0
+                    Dim allErrors As Integer = 0
                     Dim m As Double = 0
                     ' The task-wide error count is taken only when there is exactly one details
                     ' row. With zero or several rows it stays 0.
@@ -133,7 +133,7 @@ Namespace ActivityLogExport
                                     allFilesDeleted += libraryDeletedFiles
                                     allVersionsExported += libraryExportedVersions
                                     allFilesIgnored += libraryIgnoredFiles
-                                    be += libraryErrors
+                                    allErrors += libraryErrors
                                 End If
                             Next
                             Dim aw As String = CStr(allSize) & ResourceStrings.crv
@@ -153,7 +153,7 @@ Namespace ActivityLogExport
                                 pageWriter.AddRow(New Object() {ResourceStrings.csa, allFilesExported}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csb, allFilesDeleted}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csc, allFilesIgnored}, False, False, False, "")
-                                pageWriter.AddRow(New Object() {ResourceStrings.csd, be}, False, False, False, "")
+                                pageWriter.AddRow(New Object() {ResourceStrings.csd, allErrors}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
                                 If (ii > 0) Then
                                     pageWriter.AddRow(New Object() {ResourceStrings.cse}, True, False, False, "")
