@@ -62,7 +62,7 @@ Namespace ActivityLogExport
                     Dim allVersionsExported As Integer = 0
                     Dim allFilesIgnored As Integer = 0
                     Dim allErrors As Integer = 0
-                    Dim m As Double = 0
+                    Dim otherSize As Double = 0
                     ' The task-wide error count is taken only when there is exactly one details
                     ' row. With zero or several rows it stays 0.
                     If (detailsTable.Rows.Count = 1) Then
@@ -137,7 +137,7 @@ Namespace ActivityLogExport
                                 End If
                             Next
                             Dim aw As String = CStr(allSize) & ResourceStrings.crv
-                            Dim at As String = CStr(m) & ResourceStrings.crv
+                            Dim at As String = CStr(otherSize) & ResourceStrings.crv
 
                             remainingLibraries = ii - processedLibraries
                             If (remainingLibraries <= 0) Then
