@@ -72,13 +72,13 @@ Namespace ActivityLogExport
                         End If
                     End If
                     If (Not (taskSession.TaskSettings) Is Nothing) Then
-                        Dim o As LibraryDataTable = taskSession.TaskSettings.Library
+                        Dim libraryTable As LibraryDataTable = taskSession.TaskSettings.Library
                         ' ii is the divisor for progress. It is used only inside the ii > 0
                         ' branch, so it is never zero there.
-                        Dim ii As Integer = o.Rows.Count
+                        Dim ii As Integer = libraryTable.Rows.Count
                         Dim g As Integer = 0
                         If (ii > 0) Then
-                            For Each settingsLibrary As LibraryRow In o.Rows
+                            For Each settingsLibrary As LibraryRow In libraryTable.Rows
                                 ' Picks the statistics rows whose list matches this library's
                                 ' name. A library can match several rows, and their values are
                                 ' summed.
@@ -162,7 +162,7 @@ Namespace ActivityLogExport
                             ' This second pass selects and sums each library again instead of
                             ' reusing the first pass's values. Any change to the summing must be
                             ' made in both loops.
-                            For Each sectionLibrary As LibraryRow In o.Rows
+                            For Each sectionLibrary As LibraryRow In libraryTable.Rows
                                 Dim libraryRows As DataRow() = statisticsTable.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(sectionLibrary.Name))
                                 Dim sectionCount As Integer = 0
                                 Dim libraryFolders As Integer = 0
