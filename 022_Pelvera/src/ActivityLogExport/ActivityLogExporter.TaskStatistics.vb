@@ -73,11 +73,11 @@ Namespace ActivityLogExport
                     End If
                     If (Not (taskSession.TaskSettings) Is Nothing) Then
                         Dim libraryTable As LibraryDataTable = taskSession.TaskSettings.Library
-                        ' ii is the divisor for progress. It is used only inside the ii > 0
+                        ' libraryCount is the divisor for progress. It is used only inside the libraryCount > 0
                         ' branch, so it is never zero there.
-                        Dim ii As Integer = libraryTable.Rows.Count
+                        Dim libraryCount As Integer = libraryTable.Rows.Count
                         Dim g As Integer = 0
-                        If (ii > 0) Then
+                        If (libraryCount > 0) Then
                             For Each settingsLibrary As LibraryRow In libraryTable.Rows
                                 ' Picks the statistics rows whose list matches this library's
                                 ' name. A library can match several rows, and their values are
@@ -139,7 +139,7 @@ Namespace ActivityLogExport
                             Dim aw As String = CStr(allSize) & ResourceStrings.crv
                             Dim at As String = CStr(otherSize) & ResourceStrings.crv
 
-                            remainingLibraries = ii - processedLibraries
+                            remainingLibraries = libraryCount - processedLibraries
                             If (remainingLibraries <= 0) Then
                                 remainingLibraries = processedLibraries
                             End If
@@ -155,7 +155,7 @@ Namespace ActivityLogExport
                                 pageWriter.AddRow(New Object() {ResourceStrings.csc, allFilesIgnored}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {ResourceStrings.csd, allErrors}, False, False, False, "")
                                 pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
-                                If (ii > 0) Then
+                                If (libraryCount > 0) Then
                                     pageWriter.AddRow(New Object() {ResourceStrings.cse}, True, False, False, "")
                                 End If
                             End If
@@ -221,7 +221,7 @@ Namespace ActivityLogExport
                                     ' so progress reaches 100 at the last one. With 3 libraries it
                                     ' reports 33, 67 and 100.
                                     g += 1
-                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / ii * 100))
+                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / libraryCount * 100))
                                 Else
                                     If (libraryRows.Length > 0) Then
                                         Dim firstRow As DataRow = libraryRows(0)
@@ -241,7 +241,7 @@ Namespace ActivityLogExport
                                     ' This step is identical to the cha branch, so both layouts
                                     ' advance progress the same way.
                                     g += 1
-                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / ii * 100))
+                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / libraryCount * 100))
                                 End If
                             Next
                         Else
