@@ -76,7 +76,7 @@ Namespace ActivityLogExport
                         ' libraryCount is the divisor for progress. It is used only inside the libraryCount > 0
                         ' branch, so it is never zero there.
                         Dim libraryCount As Integer = libraryTable.Rows.Count
-                        Dim g As Integer = 0
+                        Dim libraryIndex As Integer = 0
                         If (libraryCount > 0) Then
                             For Each settingsLibrary As LibraryRow In libraryTable.Rows
                                 ' Picks the statistics rows whose list matches this library's
@@ -217,11 +217,11 @@ Namespace ActivityLogExport
                                         pageWriter.AddRow(New Object() {ResourceStrings.csc, sectionIgnoredFiles}, False, False, False, "")
                                         pageWriter.AddRow(New Object() {"", ""}, False, False, False, "")
                                     End If
-                                    ' g counts every library, including those with no statistics,
+                                    ' libraryIndex counts every library, including those with no statistics,
                                     ' so progress reaches 100 at the last one. With 3 libraries it
                                     ' reports 33, 67 and 100.
-                                    g += 1
-                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / libraryCount * 100))
+                                    libraryIndex += 1
+                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(libraryIndex / libraryCount * 100))
                                 Else
                                     If (libraryRows.Length > 0) Then
                                         Dim firstRow As DataRow = libraryRows(0)
@@ -240,8 +240,8 @@ Namespace ActivityLogExport
                                     End If
                                     ' This step is identical to the cha branch, so both layouts
                                     ' advance progress the same way.
-                                    g += 1
-                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(g / libraryCount * 100))
+                                    libraryIndex += 1
+                                    UpdateHost.OnProcessStatusUpdate(pageWriter.ProcessText, CInt(libraryIndex / libraryCount * 100))
                                 End If
                             Next
                         Else
