@@ -136,7 +136,7 @@ Namespace ActivityLogExport
                                     allErrors += libraryErrors
                                 End If
                             Next
-                            Dim aw As String = CStr(allSize) & ResourceStrings.crv
+                            Dim sizeText As String = CStr(allSize) & ResourceStrings.crv
                             Dim at As String = CStr(otherSize) & ResourceStrings.crv
 
                             remainingLibraries = libraryCount - processedLibraries
