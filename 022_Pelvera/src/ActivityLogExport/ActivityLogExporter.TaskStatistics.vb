@@ -137,7 +137,7 @@ Namespace ActivityLogExport
                                 End If
                             Next
                             Dim sizeText As String = CStr(allSize) & ResourceStrings.crv
-                            Dim at As String = CStr(otherSize) & ResourceStrings.crv
+                            Dim otherSizeText As String = CStr(otherSize) & ResourceStrings.crv
 
                             remainingLibraries = libraryCount - processedLibraries
                             If (remainingLibraries <= 0) Then
