@@ -7,7 +7,7 @@ using Pelvera.SharePoint.Remoting;
 namespace __n9571a7e38acef1757c493517
 {
     /// <summary>A column of a remote list as the exporter's filters read it.</summary>
-    public class ColumnDefinition : __nd840af5e531319a76129f339
+    public class ColumnDefinition : RemoteListField
     {
         public ColumnDefinition(SPField field) : base(field)
         {

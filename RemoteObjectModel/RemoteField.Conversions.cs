@@ -6,23 +6,23 @@ using Pelvera.SharePoint.Remoting;
 
 namespace __n9571a7e38acef1757c493517
 {
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         /// <summary>The 032 field behind the remote field.</summary>
-        public static implicit operator SPField(__nd840af5e531319a76129f339 field)
+        public static implicit operator SPField(RemoteListField field)
         {
             return field != null ? field._field : null;
         }
 
         /// <summary>The 032 field as the list cache holds it.</summary>
-        public static implicit operator __nd840af5e531319a76129f339(SPField field)
+        public static implicit operator RemoteListField(SPField field)
         {
-            return field != null ? new __nd840af5e531319a76129f339(field) : null;
+            return field != null ? new RemoteListField(field) : null;
         }
 
         public override bool Equals(object obj)
         {
-            __nd840af5e531319a76129f339 other = obj as __nd840af5e531319a76129f339;
+            RemoteListField other = obj as RemoteListField;
             return other != null && ReferenceEquals(_field, other._field);
         }
 

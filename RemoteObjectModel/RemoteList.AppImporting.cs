@@ -9,12 +9,12 @@ namespace __n9571a7e38acef1757c493517
         /// list has no such field.</summary>
         public string __nf5bb058c85b013f27350c177(string name)
         {
-            __nd840af5e531319a76129f339 field = __nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(name);
+            RemoteListField field = __nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(name);
             return field != null ? field.GetInternalName() : name;
         }
     }
 
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         /// <summary>True when the field must hold a value (023's updater reads it as isRequired).</summary>
         public bool __nebf296fcac8fda7c76028b0c()

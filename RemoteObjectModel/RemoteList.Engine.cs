@@ -38,7 +38,7 @@ namespace Pelvera.DocKIT.AllList.Updating
 
 namespace __n9571a7e38acef1757c493517
 {
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         public string GetTitle()
         {

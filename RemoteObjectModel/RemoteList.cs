@@ -111,15 +111,15 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>The fields of a remote list.</summary>
-    public class RemoteFieldCollection : IEnumerable<__nd840af5e531319a76129f339>
+    public class RemoteFieldCollection : IEnumerable<RemoteListField>
     {
-        private readonly List<__nd840af5e531319a76129f339> _fields = new List<__nd840af5e531319a76129f339>();
+        private readonly List<RemoteListField> _fields = new List<RemoteListField>();
 
         public RemoteFieldCollection(SPFieldCollection fields)
         {
             foreach (SPField field in fields)
             {
-                _fields.Add(new __nd840af5e531319a76129f339(field));
+                _fields.Add(new RemoteListField(field));
             }
         }
 
@@ -129,16 +129,16 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The field with this internal name, else the one with this title; null when none.</summary>
-        public __nd840af5e531319a76129f339 __ne4c57ab5376b93f4b1464415(string name)
+        public RemoteListField __ne4c57ab5376b93f4b1464415(string name)
         {
-            foreach (__nd840af5e531319a76129f339 field in _fields)
+            foreach (RemoteListField field in _fields)
             {
                 if (string.Equals(field.GetInternalName(), name, StringComparison.Ordinal))
                 {
                     return field;
                 }
             }
-            foreach (__nd840af5e531319a76129f339 field in _fields)
+            foreach (RemoteListField field in _fields)
             {
                 if (string.Equals(field.GetDisplayName(), name, StringComparison.OrdinalIgnoreCase))
                 {
@@ -148,7 +148,7 @@ namespace __n9571a7e38acef1757c493517
             return null;
         }
 
-        public IEnumerator<__nd840af5e531319a76129f339> GetEnumerator()
+        public IEnumerator<RemoteListField> GetEnumerator()
         {
             return _fields.GetEnumerator();
         }
@@ -160,11 +160,11 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>A field (column) of a remote list.</summary>
-    public partial class __nd840af5e531319a76129f339
+    public partial class RemoteListField
     {
         private readonly SPField _field;
 
-        public __nd840af5e531319a76129f339(SPField field)
+        public RemoteListField(SPField field)
         {
             _field = field;
         }

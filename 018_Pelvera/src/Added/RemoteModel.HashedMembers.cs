@@ -7,7 +7,7 @@
 using System;
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
-using ListField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using ListField = __n9571a7e38acef1757c493517.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting
 {

@@ -385,7 +385,7 @@ namespace ListUpdaterEngine
                 {
                     // A failure on one value is logged and skipped, so the remaining values are
                     // still processed.
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 value in gs.bbo)
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField value in gs.bbo)
                     {
                         try
                         {

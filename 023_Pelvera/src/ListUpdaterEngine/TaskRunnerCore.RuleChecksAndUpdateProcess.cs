@@ -979,14 +979,14 @@ namespace ListUpdaterEngine
         /// comparison does not trim fieldName. Returns the first match, or null when none matches
         /// or the lookup throws.
         /// </summary>
-        private __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 kt(string fieldName)
+        private __n9571a7e38acef1757c493517.RemoteListField kt(string fieldName)
         {
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 foundField = null;
+            __n9571a7e38acef1757c493517.RemoteListField foundField = null;
             try
             {
                 if (gr != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in gr.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in gr.__nec6e1c77fb34b500939e1aa0())
                     {
                         try
                         {

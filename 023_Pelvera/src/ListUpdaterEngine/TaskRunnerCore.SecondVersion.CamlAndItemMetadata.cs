@@ -21,7 +21,7 @@ namespace ListUpdaterEngine
     public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {
 
-		private string BuildWhereClause(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, ref a.qrUBcZ condition, ref a.c combined)
+		private string BuildWhereClause(__n9571a7e38acef1757c493517.RemoteListField field, string value, ref a.qrUBcZ condition, ref a.c combined)
 		{
 			string fieldName = field.GetInternalName();
 			// BuildWhereClause keeps a running filter across calls through its ref parameters: the
@@ -407,7 +407,7 @@ namespace ListUpdaterEngine
 			this.MetadataValidationMessage = "";
 			this.el = "";
 			this.en = null;
-			this.go = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+			this.go = new List<__n9571a7e38acef1757c493517.RemoteListField>();
 			// The default approval status is Pending, or Draft when the gp check passes.
 			// ApplyItemMetadata can later override this.
 			this.eo = SPContentApprovalStatusType.Pending;
@@ -774,7 +774,7 @@ namespace ListUpdaterEngine
 			{
 				try
 				{
-					foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in this.gp.__nec6e1c77fb34b500939e1aa0())
+					foreach (__n9571a7e38acef1757c493517.RemoteListField field in this.gp.__nec6e1c77fb34b500939e1aa0())
 					{
 						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{

@@ -19,8 +19,8 @@ namespace ListUpdaterEngine
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.RemoteListField field = null;
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
             System.Collections.Generic.List<DataColumn> columns;
             string sourceColumn;
             string source;
@@ -117,8 +117,8 @@ namespace ListUpdaterEngine
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.RemoteListField field = null;
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
             MappingColumns defaultMapping = null;
             System.Collections.Generic.List<DataColumn> columns;
             string sourceValue;
@@ -333,12 +333,12 @@ namespace ListUpdaterEngine
             DateTime minDate;
             string createdFormat;
             string createdSource;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdField;
+            __n9571a7e38acef1757c493517.RemoteListField createdField;
             string modifiedText;
             string modifiedError;
             string modifiedFormat;
             string modifiedSource;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedField;
+            __n9571a7e38acef1757c493517.RemoteListField modifiedField;
             if (gl.Metadata.ImportFileCreatedDate)
             {
                 createdText = "";

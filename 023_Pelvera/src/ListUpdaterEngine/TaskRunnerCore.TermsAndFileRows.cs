@@ -20,7 +20,7 @@ namespace ListUpdaterEngine
 		/// handler.
 		/// </summary>
 		internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails
-			CreateMissingTermPath(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
+			CreateMissingTermPath(__n9571a7e38acef1757c493517.RemoteListField spWeb, string lookuColumnValue)
 		{
 			Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails termDetails = null;
 			string errorMessage = string.Empty;
@@ -137,9 +137,9 @@ namespace ListUpdaterEngine
 		/// Same prefix walk as CreateMissingTermPath, but it works through spWeb. It also carries the parent of
 		/// the last existing term, because the creation call needs both ids.
 		/// </summary>
-		internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 lz(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
+		internal static __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 lz(__n9571a7e38acef1757c493517.RemoteListField spWeb, string lookuColumnValue)
 		{
-			__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
+			__n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
 			string errorMessage = string.Empty;
 			if (spWeb != null)
 			{
@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
 							// This prefix starts with the separator and has no root, unlike
 							// CreateMissingTermPath.
 							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
-							__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.SM2ZYZ(currentPath);
+							__n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.SM2ZYZ(currentPath);
 							if (existingTerm == null)
 							{
 								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);
@@ -238,7 +238,7 @@ namespace ListUpdaterEngine
 		/// string on any failure.
 		/// </summary>
 		private string
-			ma(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue)
+			ma(__n9571a7e38acef1757c493517.RemoteListField spWeb, string termValue)
 		{
 			a.qrUBcZ condition = null;
 			a.d combinedCondition = null;
@@ -272,7 +272,7 @@ namespace ListUpdaterEngine
 		/// refs are updated so a caller can chain further values.
 		/// </summary>
 		private string
-			mb(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
+			mb(__n9571a7e38acef1757c493517.RemoteListField spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
 		{
 			string webUrl = spWeb.GetInternalName();
 			string value = termValue;
@@ -656,7 +656,7 @@ namespace ListUpdaterEngine
 
 			iq = "";
 			it = null;
-			gq = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+			gq = new List<__n9571a7e38acef1757c493517.RemoteListField>();
 			// Approval defaults to Pending and becomes Draft only when gr's check is true.
 			iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 

@@ -15,8 +15,8 @@ namespace ListUpdaterEngine
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
 
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            __n9571a7e38acef1757c493517.RemoteListField field;
             string value;
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
             string resultValue = string.Empty;
@@ -224,8 +224,8 @@ namespace ListUpdaterEngine
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            __n9571a7e38acef1757c493517.RemoteListField field;
             string value, sourceValue, resultValue, error;
             try
             {
@@ -298,8 +298,8 @@ namespace ListUpdaterEngine
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            __n9571a7e38acef1757c493517.RemoteListField field;
             Pelvera.DocKIT.Controls.MappingColumns mapping;
             string value, resultValue, error = string.Empty;
             try
@@ -434,7 +434,7 @@ namespace ListUpdaterEngine
         /// Dispatches on the exact runtime type. GetType equality does not match derived types. An
         /// item of any other type is left unchanged, and outputValue stays null.
         /// </summary>
-        private void SetFieldValue(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private void SetFieldValue(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
         {
             outputValue = null;
             try
@@ -474,7 +474,7 @@ namespace ListUpdaterEngine
         /// conversion error, or the exception message if writing throws. The empty string means
         /// success.
         /// </summary>
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -528,7 +528,7 @@ namespace ListUpdaterEngine
             return error;
         }
 
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             return error;
         }
 
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -636,7 +636,7 @@ namespace ListUpdaterEngine
         /// Returns true only for the reference column, and only when the current action says it
         /// must not be written. Every other field returns false and is processed.
         /// </summary>
-        private bool jl(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        private bool jl(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.RemoteListField field)
         {
             try
             {
@@ -682,8 +682,8 @@ namespace ListUpdaterEngine
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
 
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.RemoteListField field = null;
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
             string error = string.Empty;
             try

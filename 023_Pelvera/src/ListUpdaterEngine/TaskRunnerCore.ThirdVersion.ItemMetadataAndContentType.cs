@@ -334,7 +334,7 @@ namespace ListUpdaterEngine {
         /// UpdateOrCreate asks the item, and every other action skips it. Null fields, other
         /// columns and exceptions all give false, so the column is then written.
         /// </summary>
-        private bool IsReferenceColumnSkipped(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        private bool IsReferenceColumnSkipped(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.RemoteListField field)
         {
             try
             {
@@ -371,9 +371,9 @@ namespace ListUpdaterEngine {
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            __n9571a7e38acef1757c493517.RemoteListField field;
             string value;
             string fieldValue;
             string error;
@@ -590,8 +590,8 @@ namespace ListUpdaterEngine {
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            __n9571a7e38acef1757c493517.RemoteListField field;
             string value;
             string sourceValue;
             string fieldValue;
@@ -672,9 +672,9 @@ namespace ListUpdaterEngine {
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            __n9571a7e38acef1757c493517.RemoteListField field;
             string value;
             string fieldValue;
             string error;

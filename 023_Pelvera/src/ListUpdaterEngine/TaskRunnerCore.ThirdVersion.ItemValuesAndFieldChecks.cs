@@ -19,8 +19,8 @@ namespace ListUpdaterEngine
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.RemoteListField field = null;
+            List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
             
             try
             {
@@ -125,8 +125,8 @@ namespace ListUpdaterEngine
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
-            List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.RemoteListField field = null;
+            List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
             
             try
             {
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
         /// field has no allowed-value list, or the builder never grows beyond one character, the
         /// input is returned unchanged.
         /// </summary>
-        private void jo(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string result)
+        private void jo(__n9571a7e38acef1757c493517.RemoteListField field, string value, out string result)
         {
             StringBuilder builder = new StringBuilder();
             bool isMatched = false;
@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
         /// Single-value form of jo. It returns the allowed spelling for a match that differs only
         /// by case, and otherwise the trimmed input. An empty input stays empty.
         /// </summary>
-        private void lV7Qv(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string result)
+        private void lV7Qv(__n9571a7e38acef1757c493517.RemoteListField field, string value, out string result)
         {
             bool isMatched = false;
             

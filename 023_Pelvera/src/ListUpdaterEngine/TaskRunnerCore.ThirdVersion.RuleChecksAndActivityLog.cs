@@ -43,7 +43,7 @@ namespace ListUpdaterEngine
                         // is logged instead.
                         if (e.GetListItemProperties() != null)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 f in fq.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField f in fq.__nec6e1c77fb34b500939e1aa0())
                             {
                                 if (f.q4CKF())
                                 {
@@ -301,15 +301,15 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Finds the library field that matches the given destination field name
         /// </summary>
-        private __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 lj(string destinationField)
+        private __n9571a7e38acef1757c493517.RemoteListField lj(string destinationField)
         {
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 cabField = null;
+            __n9571a7e38acef1757c493517.RemoteListField cabField = null;
 
             try
             {
                 if (fq != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 item in fq.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField item in fq.__nec6e1c77fb34b500939e1aa0())
                     {
                         try
                         {
@@ -887,7 +887,7 @@ namespace ListUpdaterEngine
                     // Method IDs in the batch start at 1 and increase only for fields that pass
                     // the check below.
                     int id = 1;
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 fieldItem in e.awe.Keys)
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField fieldItem in e.awe.Keys)
                     {
                         if (fieldItem.__needd011ebe1309f823169751())
                         {
@@ -1018,7 +1018,7 @@ namespace ListUpdaterEngine
                         isfirstItem = false;
                     }
 
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in e.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in e.__nec6e1c77fb34b500939e1aa0())
                     {
                         // Only fields that pass q4CKF() are recorded as library columns, which is
                         // the same filter FillRuleRow uses.
@@ -1066,7 +1066,7 @@ namespace ListUpdaterEngine
                     {
                         foreach (DataColumn item in fp.lzLcFZ.Keys)
                         {
-                            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 cabitem = null;
+                            __n9571a7e38acef1757c493517.RemoteListField cabitem = null;
                             try
                             {
                                 cabitem = fp.lzLcFZ[item];

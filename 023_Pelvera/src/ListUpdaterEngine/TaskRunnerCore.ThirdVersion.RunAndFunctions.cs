@@ -388,7 +388,7 @@ namespace ListUpdaterEngine
 
                     // Each item has its own try block, so one failing item is logged and the rest
                     // still run.
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 item in fp.awg)
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField item in fp.awg)
                         try
                         {
                             gy = u.acp();

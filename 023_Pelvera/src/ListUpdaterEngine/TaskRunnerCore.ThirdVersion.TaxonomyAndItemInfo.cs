@@ -1,6 +1,6 @@
 namespace ListUpdaterEngine {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
-        internal string ie(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb listItem, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string termValue) {
+        internal string ie(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb listItem, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string termValue) {
             // This value is only a placeholder. Both taxonomy branches overwrite it from the field
             // before any lookup.
             int lcid = 100;
@@ -73,7 +73,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                     } else if ((object)field != null) {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(trimmed);
+                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(trimmed);
                         if ((object)term == null && field.AllowsFillIn()) {
                             try {
                                 term = ig(field, trimmed);
@@ -183,7 +183,7 @@ namespace ListUpdaterEngine {
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
-                            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(label);
+                            __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(label);
                             if ((object)term == null && field.AllowsFillIn()) {
                                 try {
                                     term = ig(field, label);
@@ -235,7 +235,7 @@ namespace ListUpdaterEngine {
         /// when nothing matches or when any lookup step throws. With several same-named terms and
         /// no path, the first one returned wins.
         /// </summary>
-        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails FindTerm(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termText, int lcid) {
+        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails FindTerm(__n9571a7e38acef1757c493517.RemoteListField field, string termText, int lcid) {
             string text = string.Empty;
             bool hasPath = false;
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails match = null;
@@ -310,7 +310,7 @@ namespace ListUpdaterEngine {
         /// when every level already exists. Throws QqkTi for forbidden characters, and
         /// ApplicationException when a lookup or the create fails.
         /// </summary>
-        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
+        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(__n9571a7e38acef1757c493517.RemoteListField field, string termPath) {
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
@@ -379,8 +379,8 @@ namespace ListUpdaterEngine {
         /// Same walk as CreateMissingTermPath, but using the field's own lookup and create calls. The parent
         /// starts at Guid.Empty, so a fully missing path is created under that empty id.
         /// </summary>
-        internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 ig(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string termPath) {
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
+        internal static __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 ig(__n9571a7e38acef1757c493517.RemoteListField field, string termPath) {
+            __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
                 string[] parts = termPath.Split(new string[] { u.apc() }, System.StringSplitOptions.RemoveEmptyEntries);
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine {
                         // Prefixes here start with a bare separator rather than the field's root
                         // value.
                         string partialPath = string.Concat(u.apc(), string.Join(u.apc(), parts, 0, index + 1));
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.SM2ZYZ(partialPath);
+                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.SM2ZYZ(partialPath);
                         if ((object)existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
                             break;
@@ -457,7 +457,7 @@ namespace ListUpdaterEngine {
             fd = "";
             fe = null;
             // A fresh list per item. The ie methods add each field to it at most once.
-            fo = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            fo = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
             ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
             if (fq.__n1c5b1d8e326d96069b1abf1a()) {
                 ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;

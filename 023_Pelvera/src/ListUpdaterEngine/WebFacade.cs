@@ -396,7 +396,7 @@ namespace ListUpdaterEngine
                 // _metadataColumnsList is loaded.
                 if (_metadataColumnsList != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metaData in (System.Collections.CollectionBase)_dockitListManagement.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField metaData in (System.Collections.CollectionBase)_dockitListManagement.__nec6e1c77fb34b500939e1aa0())
                     {
                         if (metaData != null)
                         {
@@ -1358,7 +1358,7 @@ namespace ListUpdaterEngine
         /// and any other action gives true. A null column, a different name or an exception gives
         /// false.
         /// </summary>
-        private bool ValidateMetadataRule(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 _MappingColumn)
+        private bool ValidateMetadataRule(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem, __n9571a7e38acef1757c493517.RemoteListField _MappingColumn)
         {
             try
             {

@@ -60,7 +60,7 @@ namespace Pelvera.SPListX.Exporting
 
                 // Adds one entry per field of currentList, each built as b.ar.uw() + converted name +
                 // b.ar.ux(). The built text is set on the query whatever branch follows.
-                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
@@ -440,7 +440,7 @@ namespace Pelvera.SPListX.Exporting
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
@@ -905,7 +905,7 @@ namespace Pelvera.SPListX.Exporting
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }

@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="index"></param>
 
         private string GetFieldValue(
-            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field,
+            __n9571a7e38acef1757c493517.RemoteListField field,
             string index)
         {
             Dictionary<string, string> fieldValues = new Dictionary<string, string>();
@@ -1001,7 +1001,7 @@ namespace Pelvera.SPListX.Exporting
                         fz.FieldNameCollection)
                     {
                         foreach (
-                            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339
+                            __n9571a7e38acef1757c493517.RemoteListField
                                 field in (CollectionBase)
                                       currentList.__nec6e1c77fb34b500939e1aa0())
                         {

@@ -911,7 +911,7 @@ namespace Pelvera.SPListX.Exporting
 				// An unknown culture name throws before the loop, so no column is filled and only
 				// the outer log records the failure.
 				listCulture = new CultureInfo(item.__n1d5807abc8184973b577bed1(), false);
-				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in ColumnSet.bns)
+				foreach (__n9571a7e38acef1757c493517.RemoteListField enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);
 					dispName = enmDCol.GetInternalName();
@@ -1038,7 +1038,7 @@ namespace Pelvera.SPListX.Exporting
 		/// first, then the default format for the type, and then special handling for certain
 		/// types. A null value throws at ToString and is only logged, so nothing is written for it.
 		/// </summary>
-		private void WriteMetadataValue(aa columnData, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataColumn)
+		private void WriteMetadataValue(aa columnData, __n9571a7e38acef1757c493517.RemoteListField metadataColumn)
 		{   // Customize the displayed values for following metadata.
 
 			Pelvera.SPListX.Exporting.Model.MetadataFormats format;

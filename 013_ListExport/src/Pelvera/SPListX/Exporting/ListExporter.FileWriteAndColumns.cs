@@ -599,7 +599,7 @@ namespace Pelvera.SPListX.Exporting
                 // The list's locale is used, so day and month order in date strings is read the
                 // way the site formats them.
                 culture = new System.Globalization.CultureInfo(listInfo.__n1d5807abc8184973b577bed1(), false);
-                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
+                foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.azk)
                 {
                     field = new ac();
                     fieldKey = column.GetInternalName();
@@ -806,7 +806,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);
                             ac field;
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.azk)
                             {
                                 try
                                 {

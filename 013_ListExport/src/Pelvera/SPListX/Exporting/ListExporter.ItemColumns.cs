@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
 			try
 			{
 				cultureInfo = new CultureInfo(context.__n1d5807abc8184973b577bed1(), false);
-				foreach (__nd840af5e531319a76129f339 item in ColumnSet.bqy)
+				foreach (RemoteListField item in ColumnSet.bqy)
 				{
 					// The column struct is copied out of hy, changed, and stored back under the
 					// same key. Without the write-back, changes to wu would be lost.
@@ -454,7 +454,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 			}
 		}
-		private void WriteColumnValue(ak column, __nd840af5e531319a76129f339 field, __n9d3725be7786878e408922eb listItem)
+		private void WriteColumnValue(ak column, RemoteListField field, __n9d3725be7786878e408922eb listItem)
 		{
 			try
 			{
@@ -718,7 +718,7 @@ namespace Pelvera.SPListX.Exporting
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);
 							ak column;
-							foreach (__nd840af5e531319a76129f339 field in ColumnSet.bqy)
+							foreach (RemoteListField field in ColumnSet.bqy)
 							{
 								try
 								{

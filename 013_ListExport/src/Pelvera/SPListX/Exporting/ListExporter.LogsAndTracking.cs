@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                     libraryTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
                     if (!hw.Metadata.ExportMetadataColumns.Equals(ExportMetadataColumnsOptions.DontExport))
                     {
-                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 format = null;
+                        __n9571a7e38acef1757c493517.RemoteListField format = null;
                         if (hw.Metadata.ExportMetadataColumns == ExportMetadataColumnsOptions.ExportSelected)
                         {
                             foreach (string columnName in ColumnSet.bqz.Keys)
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Every known metadata format is recorded with a true flag when all
                             // columns are exported.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in ColumnSet.bqy)
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField metadataFormat in ColumnSet.bqy)
                             {
                                 logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
                             }
@@ -436,7 +436,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
                     {
                         kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
                     }
@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
                             bool found = false;
                             // The scan continues after a match, and found stays true once set.
                             // Only condition fields with no matching column in currentList go to kk.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField data in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
                                 if (string.Equals(data.GetDisplayName(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {

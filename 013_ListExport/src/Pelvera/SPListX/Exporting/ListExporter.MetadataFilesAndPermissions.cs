@@ -100,9 +100,9 @@ namespace Pelvera.SPListX.Exporting
                         {
                             view = list.woNtw().__ne4c57ab5376b93f4b1464415(viewId);
                             viewName = view.BYp5WZ();
-                            var viewColumns = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+                            var viewColumns = new List<__n9571a7e38acef1757c493517.RemoteListField>();
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in view.GetViewFields())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in view.GetViewFields())
                             {
                                 {
                                     viewColumns.Add(column);
@@ -129,7 +129,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.Metadata.MetadataFileNameMaskSelection = MetadataOptions.MetadataFileNameConventions.UseFileNameMask;
                             viewName = string.Empty;
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.bqy)
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.bqy)
                             {
                                 {
                                     if (!hy.Contains(column.GetInternalName()))
@@ -152,7 +152,7 @@ namespace Pelvera.SPListX.Exporting
                     // created below.
                     CwoPMZ(currentList, ref ColumnSet, false);
                     hy = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.bqy)
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.bqy)
                     {
                         {
                             if (!hy.Contains(column.GetInternalName()))
@@ -986,7 +986,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         {
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in columnSet.bqy)
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in columnSet.bqy)
                             {
                                 {
                                     if (!hy.ContainsKey(column.GetInternalName()))

@@ -954,7 +954,7 @@ namespace Pelvera.SPListX.Exporting
 
         private sealed partial class bf
         {
-            public bool ZkyctZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 c)
+            public bool ZkyctZ(__n9571a7e38acef1757c493517.RemoteListField c)
             {
                 // The name is compared ignoring case.
                 return c.GetDisplayName()

@@ -10,7 +10,7 @@ using ExportList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
 using ExportItem = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
 using ItemVersion = __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407;
 using VersionCollection = __n9571a7e38acef1757c493517.M6cBz;
-using ListField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using ListField = __n9571a7e38acef1757c493517.RemoteListField;
 using ExportSession = __na963f81adc3205f5338c655e.__nb572e6d50f507556cf64d7e2;
 using PathValidator = __na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6;
 

@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -285,7 +285,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))

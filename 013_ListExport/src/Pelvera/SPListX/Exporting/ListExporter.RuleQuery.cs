@@ -988,7 +988,7 @@ namespace Pelvera.SPListX.Exporting
                     // Each rule's placeholder yt is replaced by the matching field's GetInternalName()
                     // value when a field matches. Otherwise it is replaced by the eventValue
                     // parsed from the rule.
-                    IEnumerable<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> field = listColumns.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>().Where(ruleFilter.ZJmZmZ);
+                    IEnumerable<__n9571a7e38acef1757c493517.RemoteListField> field = listColumns.Cast<__n9571a7e38acef1757c493517.RemoteListField>().Where(ruleFilter.ZJmZmZ);
                     if (field.Count() > 0)
                     {
                         clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().GetInternalName());

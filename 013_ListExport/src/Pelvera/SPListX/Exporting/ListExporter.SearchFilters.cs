@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // A field with a matching display name has its name replaced in the query
                         // by the internal name from GetInternalName. Otherwise the rule's own text is used.
-                        var matches = from field in listColumns.Cast<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>() where field.EvJwZ() == fieldName select field;
+                        var matches = from field in listColumns.Cast<__n9571a7e38acef1757c493517.RemoteListField>() where field.EvJwZ() == fieldName select field;
                         if (matches.Count() > 0)
                         {
                             clImz = clImz.Replace(fieldName, matches.FirstOrDefault().GetInternalName());
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
         /// and duplicate texts are skipped without using up a number. An index that is not found
         /// returns null, not an empty string.
         /// </summary>
-        private string qm(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 web, string expXml)
+        private string qm(__n9571a7e38acef1757c493517.RemoteListField web, string expXml)
         {
             Dictionary<string, string> dicLookup = new Dictionary<string, string>();
             string strLookup = string.Empty;

@@ -682,9 +682,9 @@ namespace Pelvera.SPListX.Exporting
                 {
                     eView = eListManager.woNtw().__ne4c57ab5376b93f4b1464415(ViewId);
                     viewScope.Bmtde = eView.BYp5WZ();
-                    List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> viewFields = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+                    List<__n9571a7e38acef1757c493517.RemoteListField> viewFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in eView.GetViewFields())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in eView.GetViewFields())
                     {
                         viewFields.Add(field);
                         // A field key that appears more than once keeps its first entry in gb.
@@ -705,7 +705,7 @@ namespace Pelvera.SPListX.Exporting
                     viewScope.Bmtde = string.Empty;
 
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in ColumnSet.azk)
                     {
                         if (!gb.Contains(field.GetInternalName()))
                         {
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
                 CwoPMZ(currentList, ref ColumnSet, false);
 
                 gb = new Hashtable();
-                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
+                foreach (__n9571a7e38acef1757c493517.RemoteListField field in ColumnSet.azk)
                 {
                     if (!gb.Contains(field.GetInternalName()))
                     {

@@ -9,7 +9,7 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using DocumentFormat.OpenXml.Vml.Office;
 using Microsoft.SharePoint.Client;
 using Pelvera.XPlica.Exporting.Model;
-using IContentTypeField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using IContentTypeField = __n9571a7e38acef1757c493517.RemoteListField;
 using ISourceList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

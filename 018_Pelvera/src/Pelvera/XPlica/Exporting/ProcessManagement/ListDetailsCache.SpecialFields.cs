@@ -14,7 +14,7 @@ using Pelvera.SharePoint.Remoting;
 using Version = Pelvera.SharePoint.Remoting.SPVersion;
 using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
 using View = Pelvera.XPlica.Exporting.ProcessManagement.ListDetailsCache.FilePathInformation;
-using Field = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using Field = __n9571a7e38acef1757c493517.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -22,7 +22,7 @@ using DocumentFormat.OpenXml.CustomProperties;
 
 using RemotingConstants = Pelvera.SharePoint.Remoting.RemotingConstants;
 using ExtendedList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
-using ExtendedColumn = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using ExtendedColumn = __n9571a7e38acef1757c493517.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

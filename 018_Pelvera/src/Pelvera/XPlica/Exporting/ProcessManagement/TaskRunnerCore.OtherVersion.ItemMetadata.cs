@@ -706,7 +706,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 dv.__n965495fcc50b36c6074d23f6(false);
                 foreach (System.Data.DataColumn column in du.ExternalSourceAssociatedFields.Keys)
                 {
-                    r61hVZ.__nd840af5e531319a76129f339 field = null;
+                    r61hVZ.RemoteListField field = null;
                     try
                     {
                         field = du.ExternalSourceAssociatedFields[column];
@@ -756,7 +756,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 UUlxKZ = false;
                 foreach (System.Data.DataColumn column in du.ExternalSourceAssociatedFields.Keys)
                 {
-                    r61hVZ.__nd840af5e531319a76129f339 field = null;
+                    r61hVZ.RemoteListField field = null;
                     try
                     {
                         field = du.ExternalSourceAssociatedFields[column];
@@ -795,7 +795,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Dispatches on the exact runtime type, so subclasses of the three item types match
         /// nothing, and assignedValue then stays null.
         /// </summary>
-        private void PfXV6Z(__n83f100b874dda354e66bd637.__n9d3725be7786878e408922eb item, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue)
+        private void PfXV6Z(__n83f100b874dda354e66bd637.__n9d3725be7786878e408922eb item, r61hVZ.RemoteListField field, string value, out string assignedValue)
         {
             assignedValue = null;
             AssignMetadataFrom source = AssignMetadataFrom.SharePoint;
@@ -834,7 +834,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and for types aek and ael the value is set by the helper; every other type stores
         /// storedValue.
         /// </summary>
-        private string la(r61hVZ.__n39ffb7a14bf91d51421f087a file, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.__n39ffb7a14bf91d51421f087a file, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -892,7 +892,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return message;
         }
 
-        private string la(r61hVZ.__na01460f4534938b7c36e111a folder, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.__na01460f4534938b7c36e111a folder, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -955,7 +955,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return message;
         }
 
-        private string la(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, r61hVZ.__nd840af5e531319a76129f339 field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;
@@ -1067,7 +1067,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// list are kept, joined with adv; for example, "a;b;c" where only a and c are known gives
         /// a, adv, c. Matching is exact and case-sensitive.
         /// </summary>
-        private string lb(r61hVZ.__nd840af5e531319a76129f339 field, string values)
+        private string lb(r61hVZ.RemoteListField field, string values)
         {
             string[] parts = null;
             string result = string.Empty;
@@ -1141,7 +1141,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     dv.__n9d60999e0873437f81ae32ae(culture.DateTimeFormat.ShortDatePattern + s8MOg.p.acx() + culture.DateTimeFormat.LongTimePattern);
                     dv.__n4390fbaffb518faa00719c01(default(Pelvera.Office.SharePoint.Remoting.RequestManagement.UserIDQueryType));
 
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 field in du.SourceLibraryMetadataColumns.Keys)
+                    foreach (r61hVZ.RemoteListField field in du.SourceLibraryMetadataColumns.Keys)
                     {
                         column = du.SourceLibraryMetadataColumns[field];
                         if (field != null)

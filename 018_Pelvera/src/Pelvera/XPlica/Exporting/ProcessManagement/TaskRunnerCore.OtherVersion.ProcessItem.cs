@@ -521,7 +521,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string hResolvedUserLoginName = string.Empty;
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             // A null field value throws here, and the catch block then leaves
@@ -581,7 +581,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string hResolvedUserLoginName = string.Empty;
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
@@ -627,7 +627,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         void FindTargetColumn(string sColumnName) {
             try {
                 if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             FindTargetColumnItem(item.GetDisplayName());
@@ -647,7 +647,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         void FindTargetColumnItem(string sColumnName) {
             try {
                 if (sTargetList.__nec6e1c77fb34b500939e1aa0() != null) {
-                    foreach (r61hVZ.__nd840af5e531319a76129f339 item in sTargetList.__nec6e1c77fb34b500939e1aa0()) {
+                    foreach (r61hVZ.RemoteListField item in sTargetList.__nec6e1c77fb34b500939e1aa0()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColItem = item;
                             break;
