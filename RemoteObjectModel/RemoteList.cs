@@ -187,7 +187,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>Field type name (Text, Choice, MultiChoice, Lookup, …).</summary>
-        public string __nb0abfb095c5eae6afe17cf63()
+        public string GetFieldTypeName()
         {
             return _field.Type;
         }

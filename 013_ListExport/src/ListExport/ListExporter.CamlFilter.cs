@@ -40,15 +40,15 @@ namespace ListExport
 							ColumnDefinition column = (ColumnDefinition)obj;
 							if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.RuleConditionTable.Columns.Contains(column.GetInternalName()))
 							{
-								if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.Ү())
+								if (column.GetFieldTypeName() == StringTable.Ү())
 								{
 									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(DateTime)));
 								}
-								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ҳ())
+								else if (column.GetFieldTypeName() == StringTable.ҳ())
 								{
 									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
-								else if (column.__nb0abfb095c5eae6afe17cf63() == StringTable.ReadText0382())
+								else if (column.GetFieldTypeName() == StringTable.ReadText0382())
 								{
 									this.RuleConditionTable.Columns.Add(new DataColumn(column.GetInternalName(), typeof(double)));
 								}
@@ -139,7 +139,7 @@ namespace ListExport
 									// On a type match the sub-rule takes the column's exact
 									// display name and internal name, so the built condition uses
 									// the name the server expects.
-									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+									if (this.IsTypeCompatible(column.GetFieldTypeName(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
 										subRules.DisplayName = column.GetDisplayName();
@@ -448,7 +448,7 @@ namespace ListExport
 								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
 								{
 									found = true;
-									if (this.IsTypeCompatible(column.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+									if (this.IsTypeCompatible(column.GetFieldTypeName(), rule.SubRules.Type))
 									{
 										subRules = rule.SubRules;
 										subRules.DisplayName = column.GetDisplayName();

@@ -682,7 +682,7 @@ namespace ListExport {
                                     listRepresentation.Rows.Add(new object[] {
                                                     exportListContent.__na125081a0ea7a5c88b26f709(),
                                                     myColumn.BYp5WZ(),
-                                                    myColumn.__nb0abfb095c5eae6afe17cf63(),
+                                                    myColumn.GetFieldTypeName(),
                                                     true});
                                 }
                             }
@@ -691,7 +691,7 @@ namespace ListExport {
                                 listRepresentation.Rows.Add(new object[] {
                                                     exportListContent.__na125081a0ea7a5c88b26f709(),
                                                     cm.BYp5WZ(),
-                                                    cm.__nb0abfb095c5eae6afe17cf63(),
+                                                    cm.GetFieldTypeName(),
                                                     true});
                             }
                         }
@@ -705,7 +705,7 @@ namespace ListExport {
                         folderPriority.Rows.Add(new object[] {
                                                     exportListContent.__na125081a0ea7a5c88b26f709(),
                                                     clmn.GetDisplayName(),
-                                                    clmn.__nb0abfb095c5eae6afe17cf63()});
+                                                    clmn.GetFieldTypeName()});
                     }
                     ExportLogger.GetLogger().WriteToLog(
                         ExportStrings.abp(),

@@ -277,7 +277,7 @@ namespace ListExport
                 // used.
                 if (ExportSettings.Metadata.MetadataCustomFormats.Count > 0)
                 {
-                    matchingFormat = FindCustomFormat(field.__nb0abfb095c5eae6afe17cf63(), field.BYp5WZ());
+                    matchingFormat = FindCustomFormat(field.GetFieldTypeName(), field.BYp5WZ());
                 }
                 else
                 {

@@ -407,7 +407,7 @@ namespace ListExport
             string errorMessage = string.Empty;
             try
             {
-                if (metadataTemplate.__nb0abfb095c5eae6afe17cf63().Equals(ExportStrings.abz()) || metadataTemplate.__nb0abfb095c5eae6afe17cf63().Equals(ExportStrings.aym()))
+                if (metadataTemplate.GetFieldTypeName().Equals(ExportStrings.abz()) || metadataTemplate.GetFieldTypeName().Equals(ExportStrings.aym()))
                 {
                     errorMessage = metadataTemplate.__nf1d9f52aade849cfc0eae3a0(perColumn, ref displayValue);
                 }

@@ -68,7 +68,7 @@ namespace ListExport
                                     _MetaDataTable.Rows.Add(new object[]{
                                         pObj.__na125081a0ea7a5c88b26f709(), 
                                         objMetadataUnit.BYp5WZ(), 
-                                        objMetadataUnit.__nb0abfb095c5eae6afe17cf63(), 
+                                        objMetadataUnit.GetFieldTypeName(), 
                                         true
                                     }); 
                                 }
@@ -83,7 +83,7 @@ namespace ListExport
                                 _MetaDataTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 
                                     objMetadataUnit1.BYp5WZ(), 
-                                    objMetadataUnit1.__nb0abfb095c5eae6afe17cf63(), 
+                                    objMetadataUnit1.GetFieldTypeName(), 
                                     true
                                 });
                             }
@@ -111,7 +111,7 @@ namespace ListExport
                         _PermissionTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 
                                     objPermissionUnit.GetDisplayName(), 
-                                    objPermissionUnit.__nb0abfb095c5eae6afe17cf63()
+                                    objPermissionUnit.GetFieldTypeName()
                         });
                     }
                     if (ExportSettings.ListRuleSettings.ApplyExportCondition)

@@ -121,9 +121,9 @@ namespace ListExport
                                     {
                                         // A column is included only when
                                         // __n0d854899206c6f0fc274e1f1() is false and either its
-                                        // __nb0abfb095c5eae6afe17cf63() value equals the constant
+                                        // GetFieldTypeName() value equals the constant
                                         // or __n9b0c9453e3f0e04cee73e708() is false.
-                                        if (!column.__n0d854899206c6f0fc274e1f1() && (column.__nb0abfb095c5eae6afe17cf63() == StringTable.С() || !column.__n9b0c9453e3f0e04cee73e708()))
+                                        if (!column.__n0d854899206c6f0fc274e1f1() && (column.GetFieldTypeName() == StringTable.С() || !column.__n9b0c9453e3f0e04cee73e708()))
                                         {
                                             uu.Add(column);
                                             ut[column.GetInternalName()] = column;

@@ -253,7 +253,7 @@ namespace ListExport
                              metadataColumnName2 = StringTable.Ο();
                         }
 
-                        fieldSpec = this.qw(new FieldSpec(metadataColumnName2, column.__nb0abfb095c5eae6afe17cf63()));
+                        fieldSpec = this.qw(new FieldSpec(metadataColumnName2, column.GetFieldTypeName()));
                         builder.AppendFormat(StringTable.Π(), fieldSpec.Key,  this.GetColumnType(fieldSpec.Value));
                         builder2.AppendFormat(StringTable.Ρ(), fieldSpec.Key);
                         builder3.AppendFormat(StringTable.Σ(), new object[0]);

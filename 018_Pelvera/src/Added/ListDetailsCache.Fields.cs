@@ -74,7 +74,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             try
             {
-                string type = field.__nb0abfb095c5eae6afe17cf63();
+                string type = field.GetFieldTypeName();
                 if (!_destinationListChoiceUpdateFields.ContainsKey(field) && (type == "Choice" || type == "MultiChoice"))
                 {
                     StringCollection choices = new StringCollection();

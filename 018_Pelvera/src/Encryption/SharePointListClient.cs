@@ -620,7 +620,7 @@ namespace Encryption
 						tempDetail.MobileDefaultView = viewDetail.elNZW();
 						tempDetail.DefaultView = viewDetail.nEBhLZ();
 						tempDetail.MobileView = viewDetail.__n16d00c5ae40080cdd8159aa2();
-						tempDetail.ViewType = viewDetail.__nb0abfb095c5eae6afe17cf63();
+						tempDetail.ViewType = viewDetail.GetFieldTypeName();
 						tempDetail.Paged = viewDetail.__ncabe920fe0be094f0b27a684();
 						tempDetail.ContentTypeID = viewDetail.rqRAP();
 						// The row limit is cast without a check, so a negative limit wraps around.
@@ -691,7 +691,7 @@ namespace Encryption
 						tempDetail.MobileDefaultView = viewDetail.elNZW();
 						tempDetail.DefaultView = viewDetail.nEBhLZ();
 						tempDetail.MobileView = viewDetail.__n16d00c5ae40080cdd8159aa2();
-						tempDetail.ViewType = viewDetail.__nb0abfb095c5eae6afe17cf63();
+						tempDetail.ViewType = viewDetail.GetFieldTypeName();
 						tempDetail.Paged = viewDetail.__ncabe920fe0be094f0b27a684();
 						tempDetail.ContentTypeID = viewDetail.rqRAP();
 						tempDetail.RowLimit = (uint)viewDetail.UKZ5Z();

@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
                 // For choice-type fields already tracked in fp.awe, each new non-blank value from
                 // choiceValues is added, trimmed, to the known list. This change lasts beyond the
                 // call.
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.za() || field.__nb0abfb095c5eae6afe17cf63() == u.zb())
+                if (field.GetFieldTypeName() == u.za() || field.GetFieldTypeName() == u.zb())
                 {
                     if (this.fp.awe.ContainsKey(field))
                     {
@@ -448,7 +448,7 @@ namespace ListUpdaterEngine
                 // fieldValue to be exactly empty, with no trimming.
                 if (!choiceValuesHandled)
                 {
-                    string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+                    string fieldType = field.GetFieldTypeName();
                     if (fieldType != u.xt() && fieldType != u.υ())
                     {
                         if (isContentTypeField)

@@ -490,15 +490,15 @@ namespace ListUpdaterEngine
 			by = string.Empty;
 			try
 			{
-				if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afw())
+				if (h.GetFieldTypeName() == b.y.afw())
 				{
 					result = uBzz8Z(e, h, @as, out by);
 				}
-				else if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afx() || h.__nb0abfb095c5eae6afe17cf63() == b.y.afy())
+				else if (h.GetFieldTypeName() == b.y.afx() || h.GetFieldTypeName() == b.y.afy())
 				{
 					result = ly(e, h, @as, out by);
 				}
-				else if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afz())
+				else if (h.GetFieldTypeName() == b.y.afz())
 				{
 					result = lt(@as, out by);
 					if (!string.IsNullOrEmpty(result))
@@ -510,7 +510,7 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					string arg = h.__nb0abfb095c5eae6afe17cf63();
+					string arg = h.GetFieldTypeName();
 					if (arg != null)
 					{
 						// For the listed types the date kind is marked Local before conversion.

@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
 				// For these two field types, the values are split as multi-values and merged into
 				// gs.bbm without duplicates, trimmed and compared case-insensitively; the empty
 				// check first removes the separator text from the converted value.
-				if ((field.__nb0abfb095c5eae6afe17cf63() == b.y.Є() || field.__nb0abfb095c5eae6afe17cf63() == b.y.Ѕ()) && gs.bbm.ContainsKey(field))
+				if ((field.GetFieldTypeName() == b.y.Є() || field.GetFieldTypeName() == b.y.Ѕ()) && gs.bbm.ContainsKey(field))
 				{
 					StringCollection existingValues = gs.bbm[field];
 
@@ -464,7 +464,7 @@ namespace ListUpdaterEngine
 				}
 				else
 				{
-					string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+					string fieldType = field.GetFieldTypeName();
 
 					// Fields of these two types are never checked for missing values.
 					if (fieldType != b.y.adm() && fieldType != b.y.л())

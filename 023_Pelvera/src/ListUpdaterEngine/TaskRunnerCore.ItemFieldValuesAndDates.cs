@@ -221,7 +221,7 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(fieldValue))
                         {
-                            if ((field.__nb0abfb095c5eae6afe17cf63() == b.y.aee()) || (field.__nb0abfb095c5eae6afe17cf63() == b.y.aef()))
+                            if ((field.GetFieldTypeName() == b.y.aee()) || (field.GetFieldTypeName() == b.y.aef()))
                             {
                                 he = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.UserTemplateName, true, false);
                                 // User and domain mapping only run for fields of type aee or aef,

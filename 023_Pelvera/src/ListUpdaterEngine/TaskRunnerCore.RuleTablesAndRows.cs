@@ -234,7 +234,7 @@ namespace ListUpdaterEngine
                     {
                         if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                         {
-                            if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
+                            if (code.GetFieldTypeName() == b.y.agc())
                             {
                                 #region  Date
 
@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
 
                                 #endregion  Date
                             }
-                            else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
+                            else if (code.GetFieldTypeName() == b.y.asl())
                             {
                                 #region Number
 
@@ -262,7 +262,7 @@ namespace ListUpdaterEngine
 
                                 #endregion Number
                             }
-                            else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
+                            else if (code.GetFieldTypeName() == b.y.asm())
                             {
                                 #region Decimal
 
@@ -331,7 +331,7 @@ namespace ListUpdaterEngine
                                     columnavail = true;
                                     // If the types do not fit under kn, no filter text is built
                                     // and the mismatch is reported at line 341.
-                                    if (kn(code.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                    if (kn(code.GetFieldTypeName(), rule.SubRules.Type))
                                     {
                                         // sr_temp is the same object as rule.SubRules, so changing
                                         // its names also changes the rule's stored sub-rule.
@@ -389,7 +389,7 @@ namespace ListUpdaterEngine
                                         // The date is read in the invariant culture and treated as
                                         // UTC, so the text in the filter does not depend on the
                                         // machine's locale.
-                                        if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc() && DateTime.TryParse(sr_temp.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out result))
+                                        if (code.GetFieldTypeName() == b.y.agc() && DateTime.TryParse(sr_temp.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out result))
                                         {
                                             rule.InternalRule += sr_temp.Relation + b.y.adk() + sr_temp.InternalName + b.y.atq() +
                                                     sr_temp.Operator + b.y.atz() + result.ToString(b.y.afs()) + b.y.Ў();
@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
                         {
                             if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                             {
-                                if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
+                                if (code.GetFieldTypeName() == b.y.agc())
                                 {
                                     #region
                                     // Unparseable or empty dates are stored as DateTime.MinValue,
@@ -767,7 +767,7 @@ namespace ListUpdaterEngine
                                         qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                     #endregion
                                 }
-                                else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
+                                else if (code.GetFieldTypeName() == b.y.asl())
                                 {
                                     #region
                                     if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -780,7 +780,7 @@ namespace ListUpdaterEngine
                                         qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
                                     #endregion
                                 }
-                                else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
+                                else if (code.GetFieldTypeName() == b.y.asm())
                                 {
                                     #region
                                     if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -793,7 +793,7 @@ namespace ListUpdaterEngine
                                         qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
                                     #endregion
                                 }
-                                else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
+                                else if (code.GetFieldTypeName() == b.y.adm())
                                 {
                                     #region
                                     if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -858,7 +858,7 @@ namespace ListUpdaterEngine
                             {
                                 if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                                 {
-                                    if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
+                                    if (code.GetFieldTypeName() == b.y.agc())
                                     {
                                         #region
                                         if (DateTime.TryParse(liveRow.GetListItemProperties()[code.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
@@ -869,7 +869,7 @@ namespace ListUpdaterEngine
                                             qFzLeZ[code.GetInternalName() + b.y.ask()] = DateTime.MinValue;
                                         #endregion
                                     }
-                                    else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
+                                    else if (code.GetFieldTypeName() == b.y.asl())
                                     {
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -882,7 +882,7 @@ namespace ListUpdaterEngine
                                             qFzLeZ[code.GetInternalName() + b.y.ask()] = 0;
                                         #endregion
                                     }
-                                    else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
+                                    else if (code.GetFieldTypeName() == b.y.asm())
                                     {
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))
@@ -893,7 +893,7 @@ namespace ListUpdaterEngine
                                             qFzLeZ[code.GetInternalName() + b.y.ask()] = 0.0;
                                         #endregion
                                     }
-                                    else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
+                                    else if (code.GetFieldTypeName() == b.y.adm())
                                     {
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.GetInternalName()].ToString()))

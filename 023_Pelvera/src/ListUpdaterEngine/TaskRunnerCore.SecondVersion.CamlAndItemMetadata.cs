@@ -29,7 +29,7 @@ namespace ListUpdaterEngine
 			// later calls extend the combined one. Any exception yields an empty clause, so
 			// callers must treat an empty string as "no filter".
 			string fieldValue = value;
-			string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+			string fieldType = field.GetFieldTypeName();
 			// The join and compare operators are fixed values read here, not taken from the field,
 			// so every clause built by this method uses the same join and comparison.
 			string joinOperator = a.y.ant();

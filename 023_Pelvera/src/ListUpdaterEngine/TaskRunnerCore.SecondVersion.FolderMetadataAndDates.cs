@@ -569,20 +569,20 @@ namespace ListUpdaterEngine
             importedColumnType = string.Empty;
             try
             {
-                if ((column.__nb0abfb095c5eae6afe17cf63() == a.y.aku()))
+                if ((column.GetFieldTypeName() == a.y.aku()))
                 {
                     result = this.uBzz8Z(e, column, value, out importedColumnType);
                 }
                 else
                 {
-                    if ((((column.__nb0abfb095c5eae6afe17cf63() == a.y.akv()) 
-                                || (column.__nb0abfb095c5eae6afe17cf63() == a.y.akw()))))
+                    if ((((column.GetFieldTypeName() == a.y.akv()) 
+                                || (column.GetFieldTypeName() == a.y.akw()))))
                     {
                         result = this.hk(e, column, value, out importedColumnType);
                     }
                     else
                     {
-                        if ((column.__nb0abfb095c5eae6afe17cf63() == a.y.akx()))
+                        if ((column.GetFieldTypeName() == a.y.akx()))
                         {
                             result = this.hf(value, out importedColumnType);
                             if ((System.String.IsNullOrEmpty(result) == false))
@@ -596,7 +596,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            System.String columnType = column.__nb0abfb095c5eae6afe17cf63();
+                            System.String columnType = column.GetFieldTypeName();
                             if ((columnType != null))
                             {
                                 // Columns of these three types are marked Local before conversion,

@@ -203,7 +203,7 @@ namespace ListUpdaterEngine
                         // when the user template has at least one user mapping.
                         if (!string.IsNullOrEmpty(fieldValue))
                         {
-                            if (field.__nb0abfb095c5eae6afe17cf63() == a.y.tg() || field.__nb0abfb095c5eae6afe17cf63() == a.y.ajg())
+                            if (field.GetFieldTypeName() == a.y.tg() || field.GetFieldTypeName() == a.y.ajg())
                             {
                                 da = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gl.Lookup.UserTemplateName, true, false);
                                 if (da != null && da.PermissionsMapping.UsersList.Count > 0)

@@ -276,7 +276,7 @@ namespace ListUpdaterEngine
 		{
 			string webUrl = spWeb.GetInternalName();
 			string value = termValue;
-			string managedMetadataId = spWeb.__nb0abfb095c5eae6afe17cf63();
+			string managedMetadataId = spWeb.GetFieldTypeName();
 			string direction = b.y.ajh();
 			string sourceType = b.y.aal();
 			string query = string.Empty;

@@ -484,17 +484,17 @@ namespace ListUpdaterEngine
             {
                 // The kinds u.akw(), u.akx() and u.aky() are converted and written by their own
                 // handlers. The code below only covers the other kinds.
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                if (field.GetFieldTypeName() == u.akw())
                 {
                     error = this.uBzz8Z(item, field, value, out outputValue);
                 }
-                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                else if (field.GetFieldTypeName() == u.akx() || field.GetFieldTypeName() == u.aky())
                 {
                     error = this.ie(item, field, value, out outputValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    if (field.GetFieldTypeName() == u.akz())
                     {
                         // For u.akz(), hz produces the output, and the stored value is u.alb()
                         // followed by that output. It is written even when hz reports an error,
@@ -536,19 +536,19 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                if (field.GetFieldTypeName() == u.akw())
                 {
                     error = this.uBzz8Z(item, field, value, out outputValue);
 
                 }
-                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                else if (field.GetFieldTypeName() == u.akx() || field.GetFieldTypeName() == u.aky())
                 {
                     error = this.ie(item, field, value, out outputValue);
 
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    if (field.GetFieldTypeName() == u.akz())
                     {
                         error = this.hz(value, out outputValue);
                         if (!string.IsNullOrEmpty(error))
@@ -585,7 +585,7 @@ namespace ListUpdaterEngine
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                if (field.GetFieldTypeName() == u.akw())
                 {
                     // UUlxKZ is raised whenever a u.akw() field is handled for this kind of item.
                     // BuildFieldValues clears it before each row.
@@ -593,14 +593,14 @@ namespace ListUpdaterEngine
                     error = this.uBzz8Z(item, field, value, out outputValue);
 
                 }
-                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                else if (field.GetFieldTypeName() == u.akx() || field.GetFieldTypeName() == u.aky())
                 {
                     error = this.ie(item, field, value, out outputValue);
 
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    if (field.GetFieldTypeName() == u.akz())
                     {
                         error = this.hz(value, out outputValue);
                         if (!string.IsNullOrEmpty(error))

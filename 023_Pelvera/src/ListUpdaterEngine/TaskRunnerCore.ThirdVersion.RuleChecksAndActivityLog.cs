@@ -50,7 +50,7 @@ namespace ListUpdaterEngine
                                     // Fields whose name equals u.xn() are never copied.
                                     if (f.GetInternalName() != u.xn())
                                     {
-                                        if (f.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                        if (f.GetFieldTypeName() == u.xo())
                                         {
                                             // The text is read as UTC with the invariant culture.
                                             // It is then moved back by fq.b3xyB() minutes and cut
@@ -71,7 +71,7 @@ namespace ListUpdaterEngine
                                                 qFzLeZ[f.GetInternalName() + u.xp()] = DateTime.MinValue;
                                             }
                                         }
-                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                        else if (f.GetFieldTypeName() == u.xq())
                                         {
                                             if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
@@ -86,7 +86,7 @@ namespace ListUpdaterEngine
                                                 qFzLeZ[f.GetInternalName() + u.xp()] = 0;
                                             }
                                         }
-                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                        else if (f.GetFieldTypeName() == u.xr())
                                         {
                                             if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
@@ -99,7 +99,7 @@ namespace ListUpdaterEngine
                                                 qFzLeZ[f.GetInternalName() + u.xp()] = 0d;
                                             }
                                         }
-                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                        else if (f.GetFieldTypeName() == u.xt())
                                         {
                                             if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.GetInternalName()].ToString()))
                                             {
@@ -1024,7 +1024,7 @@ namespace ListUpdaterEngine
                         // the same filter FillRuleRow uses.
                         if (field.q4CKF())
                         {
-                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());
+                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.GetFieldTypeName(), true, field.__nebf296fcac8fda7c76028b0c());
                         }
                     }
                 }
@@ -1072,7 +1072,7 @@ namespace ListUpdaterEngine
                                 cabitem = fp.lzLcFZ[item];
                                 if (cabitem != null)
                                 {
-                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
+                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.GetFieldTypeName(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
                                 }
                                 else
                                 {

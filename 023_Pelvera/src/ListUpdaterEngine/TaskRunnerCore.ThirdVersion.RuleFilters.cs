@@ -205,11 +205,11 @@ namespace ListUpdaterEngine
                         {
                             // The column type follows the field type: DateTime, Number (double),
                             // Currency (double), and string for all other types.
-                            if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                            if (field.GetFieldTypeName() == u.xo())
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(DateTime)));
-                            else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                            else if (field.GetFieldTypeName() == u.xq())
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
-                            else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                            else if (field.GetFieldTypeName() == u.xr())
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(double)));
                             else
                                 this.RuleConditionTable.Columns.Add(new DataColumn(field.GetInternalName() + u.xp(), typeof(string)));
@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
                                 if (field.GetDisplayName() == rule.SubRules.DisplayName)
                                 {
                                     isFound = true;
-                                    if (this.IsTypeCompatible(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                    if (this.IsTypeCompatible(field.GetFieldTypeName(), rule.SubRules.Type))
                                     {
                                         MetadataSubRules subRules = rule.SubRules;
                                         // Both names are switched to the suffixed forms, so the
@@ -282,7 +282,7 @@ namespace ListUpdaterEngine
                                             // wrapped value.
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to()) + u.zt();
                                         }
-                                        else if (field.__nb0abfb095c5eae6afe17cf63() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
+                                        else if (field.GetFieldTypeName() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
                                         {
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.zu() + dateTime.ToString(u.yd()) + u.xh();
                                         }
@@ -689,7 +689,7 @@ namespace ListUpdaterEngine
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
-                                if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                if (field.GetFieldTypeName() == u.xo())
                                 {
                                     if (DateTime.TryParse(item.GetListItemProperties()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
@@ -704,7 +704,7 @@ namespace ListUpdaterEngine
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                else if (field.GetFieldTypeName() == u.xq())
                                 {
                                     // The value is parsed as double, so a fractional part is
                                     // kept. An empty value stores 0.
@@ -713,7 +713,7 @@ namespace ListUpdaterEngine
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     // double.Parse uses the current culture. An empty value stores
                                     // 0.0.
@@ -722,7 +722,7 @@ namespace ListUpdaterEngine
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                else if (field.GetFieldTypeName() == u.xt())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                     {
@@ -772,7 +772,7 @@ namespace ListUpdaterEngine
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
-                                if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                if (field.GetFieldTypeName() == u.xo())
                                 {
                                     if (DateTime.TryParse(item.GetListItemProperties()[field.GetInternalName()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
@@ -784,7 +784,7 @@ namespace ListUpdaterEngine
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = DateTime.MinValue;
                                     }
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                else if (field.GetFieldTypeName() == u.xq())
                                 {
                                     // Same rule: the value is parsed as double.
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
@@ -792,14 +792,14 @@ namespace ListUpdaterEngine
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                else if (field.GetFieldTypeName() == u.xr())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = double.Parse(item.GetListItemProperties()[field.GetInternalName()].ToString());
                                     else
                                         this.qFzLeZ[field.GetInternalName() + u.xp()] = 0.0;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                else if (field.GetFieldTypeName() == u.xt())
                                 {
                                     if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.GetInternalName()].ToString()))
                                     {

@@ -9,7 +9,7 @@ namespace ListUpdaterEngine {
             termValue = string.Empty;
             string notFound = string.Empty;
             string invalid = string.Empty;
-            string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+            string fieldType = field.GetFieldTypeName();
             // An unknown field type yields an empty error, so the caller sees success and nothing
             // is written.
             if (fieldType == null) {

@@ -161,15 +161,15 @@ namespace App.Importing
 					try
 					{
 						itemName = file.__na125081a0ea7a5c88b26f709();
-						if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cyg())
+						if (currentField.GetFieldTypeName() == ImportMessages.cyg())
 						{
 							result = ApplyResolvedValue(file, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfr() || currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.awk())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfr() || currentField.GetFieldTypeName() == ImportMessages.awk())
 						{
 							result = ResolveFieldText(file, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfs())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfs())
 						{
 							result = SplitAndResolveValues(currentValue, out message);
 							if (!String.IsNullOrEmpty(result))
@@ -194,7 +194,7 @@ namespace App.Importing
 							String.Equals(currentField.GetInternalName(), ImportMessages.awh(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetInternalName(), ImportMessages.cbo(), StringComparison.InvariantCultureIgnoreCase)))
 						{
-							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
+							string fieldType = currentField.GetFieldTypeName();
 							// For the three cfy/cfz/cga types, the field is marked Local before
 							// the value is converted, so stored dates are read as local time.
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
@@ -220,15 +220,15 @@ namespace App.Importing
 					try
 					{
 						itemName = contentItem.__na125081a0ea7a5c88b26f709();
-						if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cyg())
+						if (currentField.GetFieldTypeName() == ImportMessages.cyg())
 						{
 							result = ApplyResolvedValue(contentItem, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfr() || currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.awk())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfr() || currentField.GetFieldTypeName() == ImportMessages.awk())
 						{
 							result = ResolveFieldText(contentItem, currentField, currentValue, out message);
 						}
-						else if (currentField.__nb0abfb095c5eae6afe17cf63() == ImportMessages.cfs())
+						else if (currentField.GetFieldTypeName() == ImportMessages.cfs())
 						{
 							result = SplitAndResolveValues(currentValue, out message);
 							if (!String.IsNullOrEmpty(result))
@@ -245,7 +245,7 @@ namespace App.Importing
 							String.Equals(currentField.GetDisplayName(), ImportMessages.cgd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetDisplayName(), ImportMessages.cge(), StringComparison.InvariantCultureIgnoreCase)))
 						{
-							string fieldType = currentField.__nb0abfb095c5eae6afe17cf63();
+							string fieldType = currentField.GetFieldTypeName();
 							if (fieldType == ImportMessages.cfy() || fieldType == ImportMessages.cfz() || fieldType == ImportMessages.cga())
 							{
 								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);

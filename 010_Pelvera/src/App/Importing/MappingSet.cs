@@ -252,7 +252,7 @@ namespace App.Importing
                                         // case-sensitively. The three cases are exclusive for one
                                         // field, but across fields the last match wins: aee,
                                         // sdTYiZ and aef hold the last matching field, or stay
-                                        // null. aef also requires __nb0abfb095c5eae6afe17cf63() to
+                                        // null. aef also requires GetFieldTypeName() to
                                         // equal awk().
                                         try
                                         {
@@ -292,7 +292,7 @@ namespace App.Importing
                                                     ) &&
                                                 String.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
@@ -470,7 +470,7 @@ namespace App.Importing
                                                     ) &&
                                                 string.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
@@ -589,7 +589,7 @@ namespace App.Importing
                                                     ) &&
                                                 string.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
@@ -722,7 +722,7 @@ namespace App.Importing
                                                 ) &&
                                             string.Equals(
                                                 listField
-                                                    .__nb0abfb095c5eae6afe17cf63(),
+                                                    .GetFieldTypeName(),
                                                 ImportMessages.awk()
                                             )
                                         )
@@ -1121,7 +1121,7 @@ namespace App.Importing
                                                     ) &&
                                                 String.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
@@ -1448,7 +1448,7 @@ namespace App.Importing
                                                     ) &&
                                                 String.Equals(
                                                     listField
-                                                        .__nb0abfb095c5eae6afe17cf63(),
+                                                        .GetFieldTypeName(),
                                                     ImportMessages.awk()
                                                 )
                                             )
@@ -1626,7 +1626,7 @@ namespace App.Importing
         public CacheKey SecondaryItem { get { return sdTYiZ; } }
 
         /// <summary>
-        /// Needs both GetInternalName() equal to awj() and __nb0abfb095c5eae6afe17cf63() equal to awk().
+        /// Needs both GetInternalName() equal to awj() and GetFieldTypeName() equal to awk().
         /// Null when no field qualifies, otherwise the last qualifying field.
         /// </summary>
         public CacheKey CategoryItem { get { return aef; } }
@@ -1747,7 +1747,7 @@ namespace App.Importing
 
 
         /// <summary>
-        /// Builds a value list only for fields whose __nb0abfb095c5eae6afe17cf63() equals auq() or
+        /// Builds a value list only for fields whose GetFieldTypeName() equals auq() or
         /// aur(), ignoring case. The values are copied into a new StringCollection at call time, so
         /// later changes to the field's own collection do not show in aeq. Example: a field with 3
         /// values gives an array of length 3 and a collection of 3 entries in the same order,
@@ -1755,7 +1755,7 @@ namespace App.Importing
         /// </summary>
         private void AddTermValues(CacheKey listField)
         {
-            if (String.Equals(listField.__nb0abfb095c5eae6afe17cf63(), ImportMessages.auq(), StringComparison.InvariantCultureIgnoreCase) || String.Equals(listField.__nb0abfb095c5eae6afe17cf63(), ImportMessages.aur(), StringComparison.InvariantCultureIgnoreCase))
+            if (String.Equals(listField.GetFieldTypeName(), ImportMessages.auq(), StringComparison.InvariantCultureIgnoreCase) || String.Equals(listField.GetFieldTypeName(), ImportMessages.aur(), StringComparison.InvariantCultureIgnoreCase))
             {
                 // Count is read once to size the array; CopyTo then fills indexes 0 to Count - 1.
                 string[] values = new string[listField.__nc7f9c0771b0438e0da885fae().Count];

@@ -917,7 +917,7 @@ namespace App.ExportFilters {
                 if (column != null)
                 {
                     fieldName = column.GetInternalName();
-                    fieldType = column.__nb0abfb095c5eae6afe17cf63();
+                    fieldType = column.GetFieldTypeName();
                 }
                 string str2 = rule.Substring(num2 + 1).Trim();
                 // Null and not-null operators carry no value, so the whole remainder is the

@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 propertyType = false;
                                 if (IsMatchingPropertyType(searchRuleItem.SubRules.Type,
-                                           managedProperty.__nb0abfb095c5eae6afe17cf63()))
+                                           managedProperty.GetFieldTypeName()))
                                 {
                                     refiners.Append(searchRuleItem.InternalRule +
                                                     b.ar.Π());

@@ -1018,20 +1018,20 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // Fields of type Έ get DateTime columns, types Ή and Є get double
                                 // columns, and every other type is stored as string.
-                                if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Έ())
+                                if (field.GetFieldTypeName() == b.ar.Έ())
                                 {
                                     RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  GetInternalName(),
                                                              typeof(DateTime)))
                                         ;
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Ή())
+                                else if (field.GetFieldTypeName() == b.ar.Ή())
                                 {
                                     RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  GetInternalName(),
                                                              typeof(double)));
                                 }
-                                else if (field.__nb0abfb095c5eae6afe17cf63() == b.ar.Є())
+                                else if (field.GetFieldTypeName() == b.ar.Є())
                                 {
                                     RuleConditionTable.Columns.Add(new DataColumn(field.
                                                                  GetInternalName(),

@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
                             // Here the column exists but its type may still differ from the rule's
                             // type. A mismatch skips building a condition and falls through to the
                             // type-mismatch report below.
-                            if (this.IsMatchingFieldType(column.__nb0abfb095c5eae6afe17cf63(), rules.SubRules.Type))
+                            if (this.IsMatchingFieldType(column.GetFieldTypeName(), rules.SubRules.Type))
                             {
                                 string relation;
                                 string originalRule;
@@ -265,7 +265,7 @@ namespace Pelvera.SPListX.Exporting
                                 continue;
                             }
                             fieldFound = true;
-                            if (this.IsMatchingFieldType(column.__nb0abfb095c5eae6afe17cf63(), rules.SubRules.Type))
+                            if (this.IsMatchingFieldType(column.GetFieldTypeName(), rules.SubRules.Type))
                             {
                                 string relation;
                                 string originalRule;

@@ -471,7 +471,7 @@ namespace Pelvera.SPListX.Exporting
 				// the format for the column's type.
 				if (metadataCustomFormats.Count > 0)
 				{
-					metadataFormats = ni(field.__nb0abfb095c5eae6afe17cf63(), field.BYp5WZ());
+					metadataFormats = ni(field.GetFieldTypeName(), field.BYp5WZ());
 				}
 				else
 				{

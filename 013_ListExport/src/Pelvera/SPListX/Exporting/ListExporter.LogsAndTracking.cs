@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (format == null)
                                     logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
                                 else
-                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.__nb0abfb095c5eae6afe17cf63(), true);
+                                    logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.GetFieldTypeName(), true);
                             }
 
                         }
@@ -429,7 +429,7 @@ namespace Pelvera.SPListX.Exporting
                             // columns are exported.
                             foreach (__n9571a7e38acef1757c493517.RemoteListField metadataFormat in ColumnSet.bqy)
                             {
-                                logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
+                                logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.GetFieldTypeName(), true);
                             }
                         }
 
@@ -438,7 +438,7 @@ namespace Pelvera.SPListX.Exporting
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
                     foreach (__n9571a7e38acef1757c493517.RemoteListField documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
                     {
-                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
+                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.GetFieldTypeName());
                     }
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
 

@@ -117,7 +117,7 @@ namespace Pelvera.SPListX.Exporting
                                     // Convert.ToString turns a missing or null field into an empty
                                     // string, which the branches below store as DBNull.
                                     value = System.Convert.ToString(item.GetListItemProperties()[columnName]);
-                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    if (column.GetFieldTypeName() == bg.alj())
                                     {
                                         // The text is read as UTC and kept in UTC. Then the offset
                                         // currentList.b3xyB() in minutes is subtracted before the date
@@ -132,7 +132,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    else if (column.GetFieldTypeName() == bg.alk())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -147,7 +147,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    else if (column.GetFieldTypeName() == bg.avn())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    else if (column.GetFieldTypeName() == bg.ali())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -178,7 +178,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    else if (column.GetFieldTypeName() == bg.aoe())
                                     {
                                         XmlElement element = item.fW64OZ();
                                         // The attribute is looked up under the prefix bg.beu()
@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    else if (column.GetFieldTypeName() == bg.aaj() || column.GetFieldTypeName() == bg.aoc() || column.GetFieldTypeName() == bg.aod() || column.GetFieldTypeName() == bg.ª() || column.GetFieldTypeName() == bg.aob())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -264,7 +264,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     columnName = column.GetInternalName();
                                     value = System.Convert.ToString(folder.GetListItemProperties()[columnName]);
-                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    if (column.GetFieldTypeName() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
                                         {
@@ -275,7 +275,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    else if (column.GetFieldTypeName() == bg.alk())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    else if (column.GetFieldTypeName() == bg.avn())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -297,7 +297,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    else if (column.GetFieldTypeName() == bg.ali())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -315,7 +315,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    else if (column.GetFieldTypeName() == bg.aoe())
                                     {
                                         XmlElement element = folder.__na9167ef792f304e3461429b5();
                                         var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
@@ -333,7 +333,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    else if (column.GetFieldTypeName() == bg.aaj() || column.GetFieldTypeName() == bg.aoc() || column.GetFieldTypeName() == bg.aod() || column.GetFieldTypeName() == bg.ª() || column.GetFieldTypeName() == bg.aob())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -392,7 +392,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     columnName = column.GetInternalName();
                                     value = System.Convert.ToString(file.GetListItemProperties()[columnName]);
-                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    if (column.GetFieldTypeName() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
                                         {
@@ -403,7 +403,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    else if (column.GetFieldTypeName() == bg.alk())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -414,7 +414,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    else if (column.GetFieldTypeName() == bg.avn())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -425,7 +425,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    else if (column.GetFieldTypeName() == bg.ali())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {
@@ -443,7 +443,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    else if (column.GetFieldTypeName() == bg.aoe())
                                     {
                                         XmlElement element = file.OLJY9();
                                         var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.GetInternalName());
@@ -461,7 +461,7 @@ namespace Pelvera.SPListX.Exporting
                                             qFzLeZ[columnName] = System.DBNull.Value;
                                         }
                                     }
-                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    else if (column.GetFieldTypeName() == bg.aaj() || column.GetFieldTypeName() == bg.aoc() || column.GetFieldTypeName() == bg.aod() || column.GetFieldTypeName() == bg.ª() || column.GetFieldTypeName() == bg.aob())
                                     {
                                         if (!string.IsNullOrEmpty(value))
                                         {

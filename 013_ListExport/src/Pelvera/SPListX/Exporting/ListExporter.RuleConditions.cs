@@ -73,7 +73,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 fieldFound = true;
 
-                                if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                if (nq(field.GetFieldTypeName(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
                                     subRule.DisplayName = field.GetDisplayName();
@@ -292,7 +292,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 fieldFound = true;
 
-                                if (nq(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                if (nq(field.GetFieldTypeName(), rule.SubRules.Type))
                                 {
                                     subRule = rule.SubRules;
                                     subRule.DisplayName = field.GetDisplayName();

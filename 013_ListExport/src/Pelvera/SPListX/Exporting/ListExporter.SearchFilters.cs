@@ -695,7 +695,7 @@ namespace Pelvera.SPListX.Exporting
                             if (string.Compare(filterRule.subRules.DisplayName, metaData.__n313a0c4f1a3f0045bf215c1c(), StringComparison.InvariantCultureIgnoreCase) == 0)
                             {
                                 matchFound = true;
-                                if (qv(filterRule.subRules.type, metaData.__nb0abfb095c5eae6afe17cf63()))
+                                if (qv(filterRule.subRules.type, metaData.GetFieldTypeName()))
                                 {
                                     filter_.Append(filterRule.InternalRule + bg.Ұ());
                                 }

@@ -28,7 +28,7 @@ namespace Pelvera.SPListX.Exporting.Model
             this.Type = "";
 
             this.Name = column.BYp5WZ();
-            this.Type = column.__nb0abfb095c5eae6afe17cf63();
+            this.Type = column.GetFieldTypeName();
         }
     }
 }

@@ -177,14 +177,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 foreach (IContentTypeField field in _sourceList.__nec6e1c77fb34b500939e1aa0())
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == XPlicaListManagement15.br.adl())
+                    if (field.GetFieldTypeName() == XPlicaListManagement15.br.adl())
                     {
                         chFields.Add(field);
                     }
                 }
                 foreach (IContentTypeField field in _destinationList.__nec6e1c77fb34b500939e1aa0())
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == XPlicaListManagement15.br.adl())
+                    if (field.GetFieldTypeName() == XPlicaListManagement15.br.adl())
                     {
                         chFields.Add(field);
                     }

@@ -843,19 +843,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.Π())
+                if (field.GetFieldTypeName() == s8MOg.p.Π())
                 {
                     message = uBzz8Z(file, field, value, out assignedValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aek() || field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.ael())
+                    if (field.GetFieldTypeName() == s8MOg.p.aek() || field.GetFieldTypeName() == s8MOg.p.ael())
                     {
                         message = jd(file, field, value, out assignedValue);
                     }
                     else
                     {
-                        if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aem())
+                        if (field.GetFieldTypeName() == s8MOg.p.aem())
                         {
                             // Lookup values for type aem are taken as they are, while values from
                             // SharePoint are converted by iz, which can add a message.
@@ -901,17 +901,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             try
             {
-                if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.Π())
+                if (field.GetFieldTypeName() == s8MOg.p.Π())
                 {
                     message = uBzz8Z(folder, field, value, out assignedValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aek() || field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.ael())
+                    if (field.GetFieldTypeName() == s8MOg.p.aek() || field.GetFieldTypeName() == s8MOg.p.ael())
                     {
                         message = jd(folder, field, value, out assignedValue);
                     }
-                    else if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aem())
+                    else if (field.GetFieldTypeName() == s8MOg.p.aem())
                     {
                         if (source == AssignMetadataFrom.LookUp)
                         {
@@ -967,18 +967,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Setting UUlxKZ here is what makes ky and kz use the remote update path for this
                 // item.
-                if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.Π())
+                if (field.GetFieldTypeName() == s8MOg.p.Π())
                 {
                     UUlxKZ = true;
                     message = uBzz8Z(listItem, field, value, out assignedValue);
                 }
                 else
                 {
-                    if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aek() || field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.ael())
+                    if (field.GetFieldTypeName() == s8MOg.p.aek() || field.GetFieldTypeName() == s8MOg.p.ael())
                     {
                         message = jd(listItem, field, value, out assignedValue);
                     }
-                    else if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aem())
+                    else if (field.GetFieldTypeName() == s8MOg.p.aem())
                     {
                         if (source == AssignMetadataFrom.LookUp)
                         {
@@ -995,7 +995,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         storedValue = s8MOg.p.aeo() + assignedValue;
                     }
-                    else if (field.__nb0abfb095c5eae6afe17cf63() == s8MOg.p.aep())
+                    else if (field.GetFieldTypeName() == s8MOg.p.aep())
                     {
                         if (!string.IsNullOrEmpty(value))
                         {

@@ -527,7 +527,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             // A null field value throws here, and the catch block then leaves
                             // sColumnValue empty.
                             sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
-                            if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
+                            if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 // For a user column, only the text after the first separator is
                                 // kept. If the target site cannot resolve that login, the stripped
                                 // text is kept rather than cleared.
@@ -540,7 +540,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 }
                                 sColumnValue = hResolvedUserLoginName;
                                 break;
-                            } else if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
+                            } else if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
                                 if (string.IsNullOrEmpty(sColumnValue)) {
                                     break;
                                 }
@@ -585,7 +585,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
-                            if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
+                            if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
@@ -595,7 +595,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 }
                                 sColumnValue = hResolvedUserLoginName;
                                 break;
-                            } else if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
+                            } else if (item.GetFieldTypeName() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqurhl) {
                                 if (string.IsNullOrEmpty(sColumnValue)) {
                                     break;
                                 }

@@ -631,7 +631,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // column keeps its first collection, and the repeat is only logged.
                 if (!qz.ContainsKey(field))
                 {
-                    var fieldType = field.__nb0abfb095c5eae6afe17cf63();
+                    var fieldType = field.GetFieldTypeName();
                     // Only the two field types tested here get a value list. Other types are left
                     // out of ChoiceValues, so a missing key means "not a choice field", not "no
                     // allowed values".
@@ -693,7 +693,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 {
                     // First every field of the one type compared here is gathered. The nested loop
                     // below then checks each of them against every field in the destination.
-                    if (item.__nb0abfb095c5eae6afe17cf63() == a.y.ς())
+                    if (item.GetFieldTypeName() == a.y.ς())
                     {
                         list.Add(item);
                     }
