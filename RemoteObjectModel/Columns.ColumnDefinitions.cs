@@ -114,7 +114,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The list's columns, read once from the server.</summary>
-        public __n456d25e4a4fa10c95adecd8b __nec6e1c77fb34b500939e1aa0()
+        public __n456d25e4a4fa10c95adecd8b GetListFields()
         {
             if (_columns == null) _columns = new __n456d25e4a4fa10c95adecd8b(_list.Fields);
             return _columns;

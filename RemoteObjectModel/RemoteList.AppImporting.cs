@@ -9,7 +9,7 @@ namespace __n9571a7e38acef1757c493517
         /// list has no such field.</summary>
         public string __nf5bb058c85b013f27350c177(string name)
         {
-            RemoteListField field = __nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(name);
+            RemoteListField field = GetListFields().__ne4c57ab5376b93f4b1464415(name);
             return field != null ? field.GetInternalName() : name;
         }
     }

@@ -90,7 +90,7 @@ namespace __n9571a7e38acef1757c493517
         public string ListPath => (_list.ServerRelativeUrl ?? string.Empty).TrimStart('/');
 
         /// <summary>The list's fields, read once from the server.</summary>
-        public RemoteFieldCollection __nec6e1c77fb34b500939e1aa0()
+        public RemoteFieldCollection GetListFields()
         {
             if (_fields == null && _list != null && _list.Fields != null)
             {

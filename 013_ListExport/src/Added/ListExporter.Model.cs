@@ -283,8 +283,8 @@ namespace ListExport
         public static string FolderToSaveOutput(this ExportContext list) { return list.GetServerRelativeUrl(); }
         public static string GetFileName(this ExportContext list) { return list.GetTitle(); }
         public static string GetLogicalPath(this ExportContext list) { return list.GetServerRelativeUrl(); }
-        public static __n456d25e4a4fa10c95adecd8b GetColumnDetails(this ExportContext list) { return list.__nec6e1c77fb34b500939e1aa0(); }
-        public static __n456d25e4a4fa10c95adecd8b GetExportColumns(this ExportContext list) { return list.__nec6e1c77fb34b500939e1aa0(); }
+        public static __n456d25e4a4fa10c95adecd8b GetColumnDetails(this ExportContext list) { return list.GetListFields(); }
+        public static __n456d25e4a4fa10c95adecd8b GetExportColumns(this ExportContext list) { return list.GetListFields(); }
         public static ListNode KsvQaZOf(this ExportContext list) { return list.GetWeb(); }
         public static SPWeb GetCurrentWeb(this ExportContext list) { return list.GetParentWeb(); }
         public static ExportContext GetList(this ExportContext list) { return list; }
@@ -545,7 +545,7 @@ namespace ListExport
         public static ListViews GetViews(this __n9571a7e38acef1757c493517.ExportContext list) { return new ListViews(list.List); }
 
         /// <summary>The columns of the list by their id.</summary>
-        public static ColumnMappings GetColumnMappings(this __n9571a7e38acef1757c493517.ExportContext list) { return new ColumnMappings(list.__nec6e1c77fb34b500939e1aa0()); }
+        public static ColumnMappings GetColumnMappings(this __n9571a7e38acef1757c493517.ExportContext list) { return new ColumnMappings(list.GetListFields()); }
 
         // ---- SPWeb ----
         public static string GetName(this SPWeb web) { return web.Title; }
@@ -805,7 +805,7 @@ namespace ListExport
 
         public ViewColumns(__n9571a7e38acef1757c493517.ExportContext list)
         {
-            __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns = list.__nec6e1c77fb34b500939e1aa0();
+            __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns = list.GetListFields();
             foreach (SPView view in list.List.Views)
             {
                 List<__n9571a7e38acef1757c493517.ColumnDefinition> viewColumns = new List<__n9571a7e38acef1757c493517.ColumnDefinition>();

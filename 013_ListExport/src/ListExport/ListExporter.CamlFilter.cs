@@ -30,12 +30,12 @@ namespace ListExport
 						// display name first, so the column match below finds them.
 						if (string.Equals(field.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2082(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2092(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2102(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+							if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 							{
-								field.DisplayName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+								field.DisplayName = this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 							}
 						}
-						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
+						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.GetListFields()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
 							if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != StringTable.ReadStringAt5800Len22() && !this.RuleConditionTable.Columns.Contains(column.GetInternalName()))
@@ -120,9 +120,9 @@ namespace ListExport
 							// empty, which then matches no column.
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+									titleName = this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -130,7 +130,7 @@ namespace ListExport
 							// Columns are matched by display name, ignoring case. The first match
 							// wins, because every branch of the match breaks out of the column
 							// loop.
-							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
+							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.GetListFields()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
 								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -435,14 +435,14 @@ namespace ListExport
 						{
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
+									titleName = this.currentList.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).GetDisplayName();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
 							found = false;
-							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
+							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.GetListFields()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
 								if (string.Equals(column.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))

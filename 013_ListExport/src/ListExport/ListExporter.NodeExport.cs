@@ -282,7 +282,7 @@ namespace ListExport
                                 ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
                                 strListname = currentList.__na125081a0ea7a5c88b26f709();
                                 LoggedObjectPath = currentList.__na125081a0ea7a5c88b26f709();
-                                listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
+                                listColumns = currentList.GetListFields();
                                 App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = currentList.b3xyB();
                                 App.ExportFilters.CamlRuleBuilder.VersionMode = currentList.__n44743630dc4ac83e8f128480();
                                 // CreateRootFolder is forced to true while this list is exported;

@@ -701,7 +701,7 @@ namespace ListExport {
                         ExportStrings.abp(),
                         ExportStrings.atj(),
                         ExportStrings.atk());
-                    foreach (__n9571a7e38acef1757c493517.FieldMapping clmn in (CollectionBase)exportListContent.__nec6e1c77fb34b500939e1aa0()) {
+                    foreach (__n9571a7e38acef1757c493517.FieldMapping clmn in (CollectionBase)exportListContent.GetListFields()) {
                         folderPriority.Rows.Add(new object[] {
                                                     exportListContent.__na125081a0ea7a5c88b26f709(),
                                                     clmn.GetDisplayName(),
@@ -717,7 +717,7 @@ namespace ListExport {
                             bool typeFound = false;
                             // A condition field is recorded only when no configured column matches
                             // its display name, ignoring case.
-                            foreach (object eachObject in (CollectionBase)ExportConfig.__nec6e1c77fb34b500939e1aa0()) {
+                            foreach (object eachObject in (CollectionBase)ExportConfig.GetListFields()) {
                                 if (string.Equals(((__n9571a7e38acef1757c493517.FieldMapping)eachObject).GetDisplayName(), eachField.DisplayName, StringComparison.InvariantCultureIgnoreCase)) {
                                     typeFound = true;
                                 }

@@ -651,7 +651,7 @@ namespace ListExport
                                 ObjectUrl = currentList.__na125081a0ea7a5c88b26f709();
                                 listUrl = currentList.__na125081a0ea7a5c88b26f709();
                                 ListRootUrl = currentList.__na125081a0ea7a5c88b26f709();
-                                listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
+                                listColumns = currentList.GetListFields();
                                 // These static fields on NameNormalizer are overwritten for each
                                 // list, so they always refer to the list currently being exported.
                                 c.NameNormalizer.jYmgP = currentList.b3xyB();

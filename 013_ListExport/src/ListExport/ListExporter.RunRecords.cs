@@ -106,7 +106,7 @@ namespace ListExport
                         isLastVersion = false;
                     }
                     //To Track Permissions
-                    foreach (ColumnDefinition objPermissionUnit in pObj.__nec6e1c77fb34b500939e1aa0())
+                    foreach (ColumnDefinition objPermissionUnit in pObj.GetListFields())
                     {
                         _PermissionTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 
@@ -122,7 +122,7 @@ namespace ListExport
                             // Each configured field counts as present when any unit's name matches
                             // its display name, ignoring case and culture. The scan runs over the
                             // current item's units, not those of the record being saved.
-                            foreach (ColumnDefinition objPermissionUnit in _CurrentItem.__nec6e1c77fb34b500939e1aa0())
+                            foreach (ColumnDefinition objPermissionUnit in _CurrentItem.GetListFields())
                             {
                                 if (string.Equals(objPermissionUnit.GetDisplayName(), fDisplayName.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                     isPresent = true;

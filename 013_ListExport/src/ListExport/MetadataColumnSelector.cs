@@ -47,7 +47,7 @@ namespace ListExport
                 {
                     try
                     {
-                        uu.Add(libraryIdentity.__nec6e1c77fb34b500939e1aa0().FohdxZ(column));
+                        uu.Add(libraryIdentity.GetListFields().FohdxZ(column));
                         ut[column.GetInternalName()] = column;
                     }
                     catch (Exception ex)
@@ -93,7 +93,7 @@ namespace ListExport
                         case MetadataOptions.ExportMetadataColumnsOptions.ExportAll:
                             try
                             {
-                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.__nec6e1c77fb34b500939e1aa0())
+                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.GetListFields())
                                 {
                                     try
                                     {
@@ -115,7 +115,7 @@ namespace ListExport
                         case MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined:
                             try
                             {
-                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.__nec6e1c77fb34b500939e1aa0())
+                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.GetListFields())
                                 {
                                     try
                                     {
@@ -140,7 +140,7 @@ namespace ListExport
                                     // ItemSource use, and adds that column even if the filter
                                     // above rejected it. Dictionary.Add throws when the key is
                                     // already present; that throw is caught and logged.
-                                    defaultColumn = libraryIdentity.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.Ж());
+                                    defaultColumn = libraryIdentity.GetListFields().__ne4c57ab5376b93f4b1464415(StringTable.Ж());
                                     if (defaultColumn != null && !uu.Contains(defaultColumn))
                                     {
                                         uu.Add(defaultColumn);
@@ -177,7 +177,7 @@ namespace ListExport
                                             // in the lookup, so readers of ColumnLookup must allow
                                             // for null.
                                             ut.Add(columnName, null);
-                                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.__nec6e1c77fb34b500939e1aa0())
+                                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.GetListFields())
                                             {
                                                 try
                                                 {

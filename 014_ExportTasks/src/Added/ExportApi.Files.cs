@@ -393,7 +393,7 @@ namespace ExportApi
         public bool gZyGOZ() => Settings.Hidden;
 
         /// <summary>The list's columns (GetFieldsAsync).</summary>
-        public Task<IList<ExportContext2>> __nec6e1c77fb34b500939e1aa0() => GetFieldsAsync();
+        public Task<IList<ExportContext2>> GetListFields() => GetFieldsAsync();
     }
 }
 

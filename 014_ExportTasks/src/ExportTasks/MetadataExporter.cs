@@ -38,7 +38,7 @@ namespace ExportTasks
 				// The decoded URL is the key for Rows.Find, so the encoded and decoded forms of
 				// one URL map to the same row.
 				string text3 = HttpUtility.UrlDecode(uri.AbsoluteUri);
-				IList<ExportApi.ExportContext2> list = await currentList.__nec6e1c77fb34b500939e1aa0();
+				IList<ExportApi.ExportContext2> list = await currentList.GetListFields();
 				DataRow dataRow = yd.csb.Rows.Find(text3);
 				// Column, field and missing-field rows are added only the first time a URL is
 				// seen. Later runs refresh only the csb row, so detail rows are never duplicated.

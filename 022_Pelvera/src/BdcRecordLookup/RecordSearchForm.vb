@@ -101,7 +101,7 @@ Public Class RecordSearchForm
 
         displayName = fieldKey
 
-        For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In _bdcField.__ne076367b87d8001260849ec1().__nec6e1c77fb34b500939e1aa0()
+        For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In _bdcField.__ne076367b87d8001260849ec1().GetListFields()
             If fieldKey.Equals(mapping.GetInternalName()) Then
                 displayName = mapping.GetDisplayName()
                 Exit For

@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        FieldDefinition createdByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.έ());
+                        FieldDefinition createdByField = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.έ());
                         // Both halves of this condition reduce to userID >= 0, so errorMessage has
                         // no effect here. A failed lookup whose ID is 0 or less than zero still
                         // writes when it is 0.
@@ -376,7 +376,7 @@ namespace ListUpdaterEngine
                     this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        FieldDefinition modifiedByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.ΰ());
+                        FieldDefinition modifiedByField = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.ΰ());
                         if ((string.IsNullOrEmpty(errorMessage) && userID >= 0) || userID >= 0)
                         {
                             // Writes es, then returns. This is the last step, so the return only

@@ -286,7 +286,7 @@ namespace ListUpdaterEngine
 			{
 				if (gu != null)
 				{
-					foreach (__n9571a7e38acef1757c493517.RemoteListField value in (CollectionBase)gr.__nec6e1c77fb34b500939e1aa0())
+					foreach (__n9571a7e38acef1757c493517.RemoteListField value in (CollectionBase)gr.GetListFields())
 					{
 						// An attribute counts as missing only if it is required, belongs to gu's
 						// set, has no default, is not already mapped in gs.bbn and its value on
@@ -708,7 +708,7 @@ namespace ListUpdaterEngine
 					// as Unspecified and a rule date as Utc; gr is always left in Utc.
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						__n9571a7e38acef1757c493517.RemoteListField attribute = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
+						__n9571a7e38acef1757c493517.RemoteListField attribute = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
@@ -886,7 +886,7 @@ namespace ListUpdaterEngine
 					}
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						__n9571a7e38acef1757c493517.RemoteListField attribute2 = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.Р());
+						__n9571a7e38acef1757c493517.RemoteListField attribute2 = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);

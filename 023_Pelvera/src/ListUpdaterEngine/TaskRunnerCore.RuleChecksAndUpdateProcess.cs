@@ -957,14 +957,14 @@ namespace ListUpdaterEngine
                 _referenceField = null;
                 if (gr.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.adw());
+                    _referenceField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.adw());
                 }
                 else
                 {
-                    _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.К());
+                    _referenceField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.К());
                     if (_referenceField == null)
                     {
-                        _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.aqd());
+                        _referenceField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.aqd());
                     }
                 }
             }
@@ -986,7 +986,7 @@ namespace ListUpdaterEngine
             {
                 if (gr != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in gr.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in gr.GetListFields())
                     {
                         try
                         {

@@ -230,7 +230,7 @@ namespace ListUpdaterEngine
             {
                 if (RuleConditionTable != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
                     {
                         if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                         {
@@ -321,7 +321,7 @@ namespace ListUpdaterEngine
                     {
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
                             {
                                 // Rules are matched to columns by display name. The built text
                                 // points at the suffixed internal name, which is the column PrepareCustomMetadataRuleTableStructure
@@ -749,7 +749,7 @@ namespace ListUpdaterEngine
                         }
 
                         #region
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
                         {
                             if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                             {
@@ -854,7 +854,7 @@ namespace ListUpdaterEngine
                         if (liveRow.GetListItemProperties() != null)
                         {
                             #region
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
                             {
                                 if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                                 {

@@ -774,7 +774,7 @@ namespace ListUpdaterEngine
 			{
 				try
 				{
-					foreach (__n9571a7e38acef1757c493517.RemoteListField field in this.gp.__nec6e1c77fb34b500939e1aa0())
+					foreach (__n9571a7e38acef1757c493517.RemoteListField field in this.gp.GetListFields())
 					{
 						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{

@@ -327,7 +327,7 @@ namespace ListUpdaterEngine
             {
                 if ((this.gs != null))
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField mappedColumn in this.gp.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField mappedColumn in this.gp.GetListFields())
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
                         // listed in gs, GetDefaultValue() is empty, and it is not already a value in
@@ -786,7 +786,7 @@ namespace ListUpdaterEngine
                     // is then reset to Utc. A field value is written as Utc.
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField createdColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
+                        __n9571a7e38acef1757c493517.RemoteListField createdColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
@@ -947,7 +947,7 @@ namespace ListUpdaterEngine
                     }
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField modifiedColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
+                        __n9571a7e38acef1757c493517.RemoteListField modifiedColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);

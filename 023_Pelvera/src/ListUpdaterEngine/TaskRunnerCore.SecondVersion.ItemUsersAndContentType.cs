@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                     // positive.
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField authorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ί());
+                        __n9571a7e38acef1757c493517.RemoteListField authorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
                         // createdById > 0, as in the editor block below.
                         if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                     }
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField editorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
+                        __n9571a7e38acef1757c493517.RemoteListField editorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
                         // As for the author field, the editor is written only for a strictly
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)

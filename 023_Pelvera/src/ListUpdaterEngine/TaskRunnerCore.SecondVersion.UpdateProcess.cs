@@ -741,14 +741,14 @@ namespace ListUpdaterEngine
                 _referenceField = null;
                 if (gp.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415("Reference"); 
+                    _referenceField = gp.GetListFields().__ne4c57ab5376b93f4b1464415("Reference"); 
                 }
                 else
                 {
-                    _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.tv());
+                    _referenceField = gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.tv());
                     if ((_referenceField == null))
                     {
-                        _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.adf());
+                        _referenceField = gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.adf());
                     }
                 }
             }

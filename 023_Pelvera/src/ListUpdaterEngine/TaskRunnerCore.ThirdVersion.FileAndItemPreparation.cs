@@ -500,7 +500,7 @@ namespace ListUpdaterEngine
 
             try
             {
-                foreach (RemoteListField field in fq.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in fq.GetListFields())
                 {
                     // A field counts only if it passes q4CKF, is in fw's set, has an empty GetDefaultValue
                     // value, is not already mapped in fp.awf, and is empty on the item. All of

@@ -43,7 +43,7 @@ namespace ListUpdaterEngine
                         // is logged instead.
                         if (e.GetListItemProperties() != null)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField f in fq.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField f in fq.GetListFields())
                             {
                                 if (f.q4CKF())
                                 {
@@ -309,7 +309,7 @@ namespace ListUpdaterEngine
             {
                 if (fq != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField item in fq.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField item in fq.GetListFields())
                     {
                         try
                         {
@@ -1018,7 +1018,7 @@ namespace ListUpdaterEngine
                         isfirstItem = false;
                     }
 
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in e.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in e.GetListFields())
                     {
                         // Only fields that pass q4CKF() are recorded as library columns, which is
                         // the same filter FillRuleRow uses.

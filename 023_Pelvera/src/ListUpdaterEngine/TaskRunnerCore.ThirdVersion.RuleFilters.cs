@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
             {
                 if (this.RuleConditionTable != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
                     {
                         if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.RuleConditionTable.Columns.Contains(field.GetInternalName() + u.xp()))
                         {
@@ -240,7 +240,7 @@ namespace ListUpdaterEngine
                         // already carry an expression are appended to the filter unchanged.
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
                             {
                                 // Matching is by display name. The first field that matches is
                                 // used, and the break below ends the search.
@@ -685,7 +685,7 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
@@ -768,7 +768,7 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {

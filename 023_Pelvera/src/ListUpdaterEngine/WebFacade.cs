@@ -396,7 +396,7 @@ namespace ListUpdaterEngine
                 // _metadataColumnsList is loaded.
                 if (_metadataColumnsList != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField metaData in (System.Collections.CollectionBase)_dockitListManagement.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField metaData in (System.Collections.CollectionBase)_dockitListManagement.GetListFields())
                     {
                         if (metaData != null)
                         {

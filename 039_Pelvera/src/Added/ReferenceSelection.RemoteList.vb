@@ -49,7 +49,7 @@ Namespace ReferenceSelection
             Return items
         End Function
 
-        Public Function __nec6e1c77fb34b500939e1aa0() As List(Of ReferenceItem)
+        Public Function GetListFields() As List(Of ReferenceItem)
             Return items
         End Function
     End Class

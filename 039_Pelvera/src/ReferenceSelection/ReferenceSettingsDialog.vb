@@ -486,9 +486,9 @@ Partial Public Class ReferenceSettingsDialog
             ' same URL until the text is edited.
             Me.UrlTextBox.Tag = Me.UrlTextBox.Text
             If Me.currentList IsNot Nothing Then
-                If Me.currentList.__nec6e1c77fb34b500939e1aa0() IsNot Nothing Then
+                If Me.currentList.GetListFields() IsNot Nothing Then
                     Dim field As ReferenceItem
-                    For Each field In Me.currentList.__nec6e1c77fb34b500939e1aa0()
+                    For Each field In Me.currentList.GetListFields()
                         Me.AvailableFieldsListBox.Items.Add(field.GetDisplayName())
                     Next
                     ' The list is sorted and uses MultiSimple selection, so this preselects the

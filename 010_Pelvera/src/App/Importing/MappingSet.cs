@@ -147,7 +147,7 @@ namespace App.Importing
                                     CacheKey
                                         listField in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -407,7 +407,7 @@ namespace App.Importing
                                         listField
                                     in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -660,7 +660,7 @@ namespace App.Importing
                                     listField
                                 in
                                     libraryIdentity
-                                        .__nec6e1c77fb34b500939e1aa0()
+                                        .GetListFields()
                             )
                             {
                                 try
@@ -831,7 +831,7 @@ namespace App.Importing
                                         listField
                                     in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -1222,7 +1222,7 @@ namespace App.Importing
                                         listField
                                     in
                                         libraryIdentity
-                                            .__nec6e1c77fb34b500939e1aa0()
+                                            .GetListFields()
                                 )
                                 {
                                     try
@@ -1806,7 +1806,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1822,7 +1822,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1838,7 +1838,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1854,7 +1854,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedDate, true, CultureInfo.InvariantCulture) == 0)
@@ -1870,7 +1870,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderCreatedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1886,7 +1886,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderModifiedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1902,7 +1902,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileCreatedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1918,7 +1918,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileModifiedBy, true, CultureInfo.InvariantCulture) == 0)
@@ -1934,7 +1934,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentType, true, CultureInfo.InvariantCulture) == 0)
@@ -1950,7 +1950,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentType, true, CultureInfo.InvariantCulture) == 0)
@@ -1968,7 +1968,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)
@@ -1991,7 +1991,7 @@ namespace App.Importing
                         CacheKey
                             listField in
                             libraryIdentity
-                                .__nec6e1c77fb34b500939e1aa0()
+                                .GetListFields()
                     )
                     {
                         if (String.Compare(listField.GetDisplayName(), mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, CultureInfo.InvariantCulture) == 0)

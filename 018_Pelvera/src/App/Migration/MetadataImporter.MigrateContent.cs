@@ -45,7 +45,7 @@ namespace App.Migration
                     if (ExportConfig.ItemRuleSettings.ApplyMigrationCondition == true && ExportConfig.ItemMetadataRules.Count > 0 && ExportConfig.ItemRuleSettings.MigrateIfRuleSatisfied == true)
                     {
                         List<MigrationRules> drRulData = ExpandSubRules(ExportConfig.ItemMetadataRules);
-                        ApplyMigrationRules(drRulData, FieldMappingSource.__nec6e1c77fb34b500939e1aa0(), false, false);
+                        ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), false, false);
                         // When migration is disabled, the reason is cleared so no skip is
                         // reported.
                         if (isMigrationDisabled)
@@ -114,7 +114,7 @@ namespace App.Migration
                     if (ExportConfig.FolderRuleSettings.ApplyMigrationCondition == true && ExportConfig.FolderMetadataRules.Count > 0 && ExportConfig.FolderRuleSettings.MigrateIfRuleSatisfied == true)
                     {
                         List<MigrationRules> drRulData = ExpandSubRules(ExportConfig.FolderMetadataRules);
-                        ApplyMigrationRules(drRulData, FieldMappingSource.__nec6e1c77fb34b500939e1aa0(), true, false);
+                        ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), true, false);
                         if (isMigrationDisabled)
                         {
                             N5FvlZ = string.Empty;
@@ -177,7 +177,7 @@ namespace App.Migration
                      if (ExportConfig.ItemRuleSettings.ApplyMigrationCondition == true && ExportConfig.ItemMetadataRules.Count > 0 && ExportConfig.ItemRuleSettings.MigrateIfRuleSatisfied == true)
                     {
                         List<MigrationRules> drRulData = ExpandSubRules(ExportConfig.ItemMetadataRules);
-                        ApplyMigrationRules(drRulData, FieldMappingSource.__nec6e1c77fb34b500939e1aa0(), false, false);
+                        ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), false, false);
                         if (isMigrationDisabled)
                         {
                             N5FvlZ = string.Empty;

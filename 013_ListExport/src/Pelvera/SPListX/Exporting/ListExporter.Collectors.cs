@@ -60,7 +60,7 @@ namespace Pelvera.SPListX.Exporting
 
                 // Adds one entry per field of currentList, each built as b.ar.uw() + converted name +
                 // b.ar.ux(). The built text is set on the query whatever branch follows.
-                foreach (RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.GetListFields())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
@@ -113,13 +113,13 @@ namespace Pelvera.SPListX.Exporting
                             // With no view and no user query, the query depends on which of two
                             // fields the list has. The b.ar.uz() field is checked first, and a
                             // list with neither field gets an empty query.
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
                             {
                                 mn.iNo03Z(b.ar.vh());
                             }
                             else
                             {
-                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
                                 {
                                     mn.iNo03Z(b.ar.vc());
                                 }
@@ -440,7 +440,7 @@ namespace Pelvera.SPListX.Exporting
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.GetListFields())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
@@ -481,13 +481,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
                             {
                                 mv.iNo03Z(b.ar.va());
                             }
                             else
                             {
-                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
                                 {
                                     mv.iNo03Z(b.ar.vc());
                                 }
@@ -905,7 +905,7 @@ namespace Pelvera.SPListX.Exporting
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
+                foreach (RemoteListField field in currentList.GetListFields())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.GetInternalName()) + b.ar.ux());
                 }
@@ -946,13 +946,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
                             {
                                 ni.iNo03Z(b.ar.vh());
                             }
                             else
                             {
-                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
                                 {
                                     ni.iNo03Z(b.ar.vc());
                                 }

@@ -1003,7 +1003,7 @@ namespace Pelvera.SPListX.Exporting
                         foreach (
                             __n9571a7e38acef1757c493517.RemoteListField
                                 field in (CollectionBase)
-                                      currentList.__nec6e1c77fb34b500939e1aa0())
+                                      currentList.GetListFields())
                         {
                             // A column is skipped when the field's internal name equals Ѓ, or when
                             // a column with that name already exists. The existence check prevents

@@ -41,7 +41,7 @@ namespace Pelvera.SPListX.Exporting
                         // Rules are matched to columns by display name, ignoring case under the
                         // invariant culture. The loop breaks at the first match, so a duplicate
                         // display name later in the list is never used.
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField column in (IEnumerable)this.currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
                         {
                             // fieldFound is cleared on every column that does not match and set
                             // only on a match. After the loop it shows whether some column matched
@@ -257,7 +257,7 @@ namespace Pelvera.SPListX.Exporting
                     if (rules.SubRules != null)
                     {
                         rules.SubRules.DisplayName = rules.SubRules.DisplayName.Replace(b.ar.н(), string.Empty).Trim();
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField column in (IEnumerable)this.currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
                         {
                             if (!string.Equals(column.GetDisplayName(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {

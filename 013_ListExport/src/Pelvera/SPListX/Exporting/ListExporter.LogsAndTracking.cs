@@ -436,7 +436,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField documentLibraryColumnInformation in listViewFormatted.GetListFields())
                     {
                         kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.GetFieldTypeName());
                     }
@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
                             bool found = false;
                             // The scan continues after a match, and found stays true once set.
                             // Only condition fields with no matching column in currentList go to kk.
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField data in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField data in currentList.GetListFields())
                             {
                                 if (string.Equals(data.GetDisplayName(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {

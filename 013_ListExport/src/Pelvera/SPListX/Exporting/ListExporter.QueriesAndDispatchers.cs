@@ -292,7 +292,7 @@ namespace Pelvera.SPListX.Exporting
                             // bg.abk(). The first field found decides the default query. If
                             // neither exists, the query is left empty.
                             if (
-                                currentList.__nec6e1c77fb34b500939e1aa0()
+                                currentList.GetListFields()
                                       .__ne4c57ab5376b93f4b1464415(bg.abi())
                                 != null
                             )
@@ -300,7 +300,7 @@ namespace Pelvera.SPListX.Exporting
                                 query.iNo03Z(bg.abj());
                             }
                             else if (
-                                currentList.__nec6e1c77fb34b500939e1aa0()
+                                currentList.GetListFields()
                                       .__ne4c57ab5376b93f4b1464415(bg.abk())
                                 != null
                             )

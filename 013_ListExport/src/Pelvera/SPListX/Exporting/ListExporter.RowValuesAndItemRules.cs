@@ -107,7 +107,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.GetListFields())
                             {
                                 // A field is matched to a column by display name, ignoring case.
                                 // Columns whose internal name is bg.г() are skipped.
@@ -258,7 +258,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.GetListFields())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
@@ -386,7 +386,7 @@ namespace Pelvera.SPListX.Exporting
 
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.GetListFields())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {

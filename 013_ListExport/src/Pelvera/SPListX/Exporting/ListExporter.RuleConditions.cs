@@ -55,9 +55,9 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
+                                modifiedByName = currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
                             }
                             // modifiedByName is declared outside the loop. If the lookup returns
                             // null, DisplayName gets the value found for an earlier rule, or an
@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.GetListFields())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -277,15 +277,15 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
+                                modifiedByName = currentList.GetListFields().__ne4c57ab5376b93f4b1464415(bg.abi()).GetDisplayName();
                             }
                             rule.SubRules.DisplayName = modifiedByName;
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.GetListFields())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))

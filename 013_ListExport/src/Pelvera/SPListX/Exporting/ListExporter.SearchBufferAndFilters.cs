@@ -956,7 +956,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (currentList != null)
                                 {
                                     PrepareCustomMetadataRuleTableStructure();
-                                    listColumns = currentList.__nec6e1c77fb34b500939e1aa0();
+                                    listColumns = currentList.GetListFields();
                                     b.x.jYmgP = currentList.b3xyB();
                                     b.x.baf = currentList.__n44743630dc4ac83e8f128480();
                                     b.x.bae = currentList.GetWeb();

@@ -86,7 +86,7 @@ namespace Pelvera.SPListX.Exporting
                                 ObjectUrl = listInfo.__na125081a0ea7a5c88b26f709();
                                 currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
                                 LoggedObjectPath = listInfo.__na125081a0ea7a5c88b26f709();
-                                listColumns = listInfo.__nec6e1c77fb34b500939e1aa0();
+                                listColumns = listInfo.GetListFields();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
                                 // Root folder creation is forced on while this site is exported;

@@ -41,13 +41,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // without changing the template can match nothing.
                         if (_taskSettings.Lookup.UseInternalNameForMapping)
                         {
-                            cFields = from dField in _destinationList.__nec6e1c77fb34b500939e1aa0().Cast<IContentTypeField>()
+                            cFields = from dField in _destinationList.GetListFields().Cast<IContentTypeField>()
                                       where string.Equals(dField.GetInternalName(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
                                       select dField;
                         }
                         else
                         {
-                            cFields = from dField in _destinationList.__nec6e1c77fb34b500939e1aa0().Cast<IContentTypeField>()
+                            cFields = from dField in _destinationList.GetListFields().Cast<IContentTypeField>()
                                       where string.Equals(dField.GetDisplayName(), mColumns.Destination, StringComparison.InvariantCultureIgnoreCase)
                                       select dField;
                         }
@@ -175,14 +175,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             List<IContentTypeField> chFields = new List<IContentTypeField>();
             try
             {
-                foreach (IContentTypeField field in _sourceList.__nec6e1c77fb34b500939e1aa0())
+                foreach (IContentTypeField field in _sourceList.GetListFields())
                 {
                     if (field.GetFieldTypeName() == XPlicaListManagement15.br.adl())
                     {
                         chFields.Add(field);
                     }
                 }
-                foreach (IContentTypeField field in _destinationList.__nec6e1c77fb34b500939e1aa0())
+                foreach (IContentTypeField field in _destinationList.GetListFields())
                 {
                     if (field.GetFieldTypeName() == XPlicaListManagement15.br.adl())
                     {
@@ -194,12 +194,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // for each match.
                 foreach (IContentTypeField ctField in chFields)
                 {
-                    foreach (IContentTypeField sField in _sourceList.__nec6e1c77fb34b500939e1aa0())
+                    foreach (IContentTypeField sField in _sourceList.GetListFields())
                     {
                         if (ctField.GetInternalName() == sField.__n33dd9be01c7f2c7e64f0c2fe())
                             _taxonomyHiddenNoteFields.Add(ctField);
                     }
-                    foreach (IContentTypeField dField in _destinationList.__nec6e1c77fb34b500939e1aa0())
+                    foreach (IContentTypeField dField in _destinationList.GetListFields())
                     {
                         if (ctField.GetInternalName() == dField.__n33dd9be01c7f2c7e64f0c2fe())
                             _taxonomyHiddenNoteFields.Add(ctField);
@@ -208,19 +208,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 // A lookup that does not find the name returns null, so each fixed name is added
                 // only for the lists that contain it.
-                IContentTypeField sHiddenNoteField = _sourceList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
+                IContentTypeField sHiddenNoteField = _sourceList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
                 if (sHiddenNoteField != null)
                     _taxonomyHiddenNoteFields.Add(sHiddenNoteField);
 
-                IContentTypeField sHiddenNoteMultiField = _sourceList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
+                IContentTypeField sHiddenNoteMultiField = _sourceList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
                 if (sHiddenNoteMultiField != null)
                     _taxonomyHiddenNoteFields.Add(sHiddenNoteMultiField);
 
-                IContentTypeField dHiddenNoteField = _destinationList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
+                IContentTypeField dHiddenNoteField = _destinationList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adm());
                 if (dHiddenNoteField != null)
                     _taxonomyHiddenNoteFields.Add(dHiddenNoteField);
 
-                IContentTypeField dHiddenNoteMultiField = _destinationList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
+                IContentTypeField dHiddenNoteMultiField = _destinationList.GetListFields().__ne4c57ab5376b93f4b1464415(XPlicaListManagement15.br.adn());
                 if (dHiddenNoteMultiField != null)
                     _taxonomyHiddenNoteFields.Add(dHiddenNoteMultiField);
 

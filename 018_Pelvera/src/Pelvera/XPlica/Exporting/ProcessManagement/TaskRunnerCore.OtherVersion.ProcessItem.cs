@@ -520,8 +520,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
-                if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
-                    foreach (r61hVZ.RemoteListField item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sSourceList.GetListFields() != null && s_spitemad != null) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             // A null field value throws here, and the catch block then leaves
@@ -580,8 +580,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             sColumnValue = "";
             string hResolvedUserLoginName = string.Empty;
             try {
-                if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null && s_spitemad != null) {
-                    foreach (r61hVZ.RemoteListField item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sSourceList.GetListFields() != null && s_spitemad != null) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             sColumnValue = s_spitemad.GetListItemProperties()[item.GetInternalName()].ToString();
@@ -626,8 +626,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// </summary>
         void FindTargetColumn(string sColumnName) {
             try {
-                if (sSourceList.__nec6e1c77fb34b500939e1aa0() != null) {
-                    foreach (r61hVZ.RemoteListField item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sSourceList.GetListFields() != null) {
+                    foreach (r61hVZ.RemoteListField item in sSourceList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
                             FindTargetColumnItem(item.GetDisplayName());
@@ -646,8 +646,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// </summary>
         void FindTargetColumnItem(string sColumnName) {
             try {
-                if (sTargetList.__nec6e1c77fb34b500939e1aa0() != null) {
-                    foreach (r61hVZ.RemoteListField item in sTargetList.__nec6e1c77fb34b500939e1aa0()) {
+                if (sTargetList.GetListFields() != null) {
+                    foreach (r61hVZ.RemoteListField item in sTargetList.GetListFields()) {
                         if (string.Compare(item.GetDisplayName(), sColumnName, StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColItem = item;
                             break;

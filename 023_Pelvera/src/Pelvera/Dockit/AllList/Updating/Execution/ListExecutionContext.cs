@@ -130,8 +130,8 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
             {
                 // The lookup is by name on the destination's field collection. If no field has
                 // that name, the result may be null, and nothing here checks for it.
-                rh = qw.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ї());
-                sdTYiZ = qw.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ј());
+                rh = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ї());
+                sdTYiZ = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ј());
             }
             catch (Exception ex)
             {
@@ -156,7 +156,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // that does not change the result of IsSystemMetadata.
                 if (metadataSettings.FileCreatedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -166,7 +166,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileModifiedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -176,7 +176,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderCreatedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -186,7 +186,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderModifiedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -196,7 +196,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderCreatedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -206,7 +206,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderModifiedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -216,7 +216,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileCreatedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -226,7 +226,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileModifiedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -238,7 +238,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // SelectedColumn, which matches the rule used in PopulateReadOnlyColumns.
                 if (metadataSettings.FileContentTypeOption == ContentTypeOptions.All)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -248,7 +248,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderContentTypeOption == ContentTypeOptions.All)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -258,7 +258,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileContentApprovalStatus == ContentApprovalStatusOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -268,7 +268,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileApproverCommentsOption == ApproverCommentOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -278,7 +278,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderContentApprovalStatus == ContentApprovalStatusOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -288,7 +288,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderApproverCommentsOption == ApproverCommentOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -300,7 +300,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // empty name never matches a field.
                 if (metadataSettings.ReferenceOption && !string.IsNullOrEmpty(metadataSettings.ReferenceColumn))
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.ReferenceColumn, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -364,7 +364,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                         // DataColumn instance appears twice in the list, Add throws. The outer
                         // catch logs this and skips the second copy.
                         ra.Add(col, null);
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
                         {
                             try
                             {
@@ -689,7 +689,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
             List<__n9571a7e38acef1757c493517.RemoteListField> list = new List<__n9571a7e38acef1757c493517.RemoteListField>();
             try
             {
-                foreach (__n9571a7e38acef1757c493517.RemoteListField item in qw.__nec6e1c77fb34b500939e1aa0())
+                foreach (__n9571a7e38acef1757c493517.RemoteListField item in qw.GetListFields())
                 {
                     // First every field of the one type compared here is gathered. The nested loop
                     // below then checks each of them against every field in the destination.
@@ -700,7 +700,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 foreach (__n9571a7e38acef1757c493517.RemoteListField item in list)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField item2 in qw.__nec6e1c77fb34b500939e1aa0())
+                    foreach (__n9571a7e38acef1757c493517.RemoteListField item2 in qw.GetListFields())
                     {
                         // A gathered field is added once for every destination field whose value
                         // matches its own. It can appear in LookupFields several times, or not at
@@ -713,13 +713,13 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 // The two named fields are appended only when they exist. A list without them
                 // still builds without error.
-                __n9571a7e38acef1757c493517.RemoteListField fileLeafRef = qw.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.σ());
+                __n9571a7e38acef1757c493517.RemoteListField fileLeafRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.σ());
                 if (fileLeafRef != null)
                 {
                     rg.Add(fileLeafRef);
                 }
 
-                __n9571a7e38acef1757c493517.RemoteListField fileRef = qw.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.τ());
+                __n9571a7e38acef1757c493517.RemoteListField fileRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.τ());
                 if (fileRef != null)
                 {
                     rg.Add(fileRef);
