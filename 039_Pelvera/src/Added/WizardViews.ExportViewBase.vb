@@ -48,7 +48,7 @@ Public MustInherit Class ExportViewBase
         End Get
     End Property
 
-    Protected ReadOnly Property __nc79228f6f72fd3b8f116fcea() As LinkedList(Of String)
+    Protected ReadOnly Property PageOrder() As LinkedList(Of String)
         Get
             Return ViewNames
         End Get

@@ -105,20 +105,20 @@ Namespace App.ExportTasks
         Protected Overrides Sub Initialize()
 
             ' Populates views to be activated
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hba())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbn())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbm())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbf())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.gwm())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hav())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.haw())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hau())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbb())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.has())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hat())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hax())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbd())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.fyc())
+            PageOrder.AddLast(Strings2.hba())
+            PageOrder.AddLast(Strings2.hbn())
+            PageOrder.AddLast(Strings2.hbm())
+            PageOrder.AddLast(Strings2.hbf())
+            PageOrder.AddLast(Strings2.gwm())
+            PageOrder.AddLast(Strings2.hav())
+            PageOrder.AddLast(Strings2.haw())
+            PageOrder.AddLast(Strings2.hau())
+            PageOrder.AddLast(Strings2.hbb())
+            PageOrder.AddLast(Strings2.has())
+            PageOrder.AddLast(Strings2.hat())
+            PageOrder.AddLast(Strings2.hax())
+            PageOrder.AddLast(Strings2.hbd())
+            PageOrder.AddLast(Strings2.fyc())
 
         End Sub
 
@@ -290,13 +290,13 @@ Namespace App.ExportTasks
         ''' </summary>
         Private Sub InsertViewAfter(ByVal name As String, ByVal nextName As String)
 
-            If Not __nc79228f6f72fd3b8f116fcea.Contains(nextName) Then
+            If Not PageOrder.Contains(nextName) Then
 
-                Dim nextNode As LinkedListNode(Of String) = __nc79228f6f72fd3b8f116fcea.Find(name)
+                Dim nextNode As LinkedListNode(Of String) = PageOrder.Find(name)
 
                 If nextNode IsNot Nothing Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddAfter(nextNode, nextName)
+                    PageOrder.AddAfter(nextNode, nextName)
 
                 End If
 
@@ -311,11 +311,11 @@ Namespace App.ExportTasks
         ''' </summary>
         Private Sub RemoveView(ByVal name As String)
 
-            If __nc79228f6f72fd3b8f116fcea.Contains(name) Then
+            If PageOrder.Contains(name) Then
 
                 ' LinkedList.Remove removes the first match, and InsertViewAfter keeps names
                 ' unique, so this removes the only entry.
-                __nc79228f6f72fd3b8f116fcea.Remove(name)
+                PageOrder.Remove(name)
 
             End If
 
@@ -438,42 +438,42 @@ Namespace App.ExportTasks
         Protected Overrides Sub Initialize()
 
             ' Populates views to be activated
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hba())
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbp())
+            PageOrder.AddLast(Strings2.hba())
+            PageOrder.AddLast(Strings2.hbp())
 
             ' hbo, hbk, hbg and hbj are only listed when the retry option is not ImSJ5l.
             If Me.m_taskSettings.retry.[option] <> RetrySettings.retry.No Then
 
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbo())
+                PageOrder.AddLast(Strings2.hbo())
 
                 ' Contains here is a substring test on the returned string.
                 If Not Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftn()) Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbk())
+                    PageOrder.AddLast(Strings2.hbk())
 
                 End If
 
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbg())
+                PageOrder.AddLast(Strings2.hbg())
 
                 If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbj())
+                    PageOrder.AddLast(Strings2.hbj())
 
                 End If
 
             End If
 
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbh())
+            PageOrder.AddLast(Strings2.hbh())
 
             ' hbl and hbi are always added together and in this order.
             If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvc()) Or Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvd()) Then
 
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbl())
-                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbi())
+                PageOrder.AddLast(Strings2.hbl())
+                PageOrder.AddLast(Strings2.hbi())
 
             End If
 
-            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.fyc())
+            PageOrder.AddLast(Strings2.fyc())
 
         End Sub
 
@@ -670,13 +670,13 @@ Namespace App.ExportTasks
         ''' </summary>
         Private Sub InsertViewAfter(ByVal name As String, ByVal nextName As String)
 
-            If Not __nc79228f6f72fd3b8f116fcea.Contains(nextName) Then
+            If Not PageOrder.Contains(nextName) Then
 
-                Dim nextNode As LinkedListNode(Of String) = __nc79228f6f72fd3b8f116fcea.Find(name)
+                Dim nextNode As LinkedListNode(Of String) = PageOrder.Find(name)
 
                 If nextNode IsNot Nothing Then
 
-                    __nc79228f6f72fd3b8f116fcea.AddAfter(nextNode, nextName)
+                    PageOrder.AddAfter(nextNode, nextName)
 
                 End If
 
@@ -691,9 +691,9 @@ Namespace App.ExportTasks
         ''' </summary>
         Private Sub RemoveView(ByVal name As String)
 
-            If __nc79228f6f72fd3b8f116fcea.Contains(name) Then
+            If PageOrder.Contains(name) Then
 
-                __nc79228f6f72fd3b8f116fcea.Remove(name)
+                PageOrder.Remove(name)
 
             End If
 
