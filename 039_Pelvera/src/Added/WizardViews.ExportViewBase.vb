@@ -63,7 +63,7 @@ Public MustInherit Class ExportViewBase
         End Get
     End Property
 
-    Protected ReadOnly Property __n4fcdf216cded4d1ebcf4b029() As Dictionary(Of String, Pelvera.Windows.Application.UI.IView)
+    Protected ReadOnly Property CreatedPages() As Dictionary(Of String, Pelvera.Windows.Application.UI.IView)
         Get
             Return ViewContainer
         End Get

@@ -270,14 +270,14 @@ Namespace App.ExportTasks
 #Region " Methods "
 
         ''' <summary>
-        ''' Only pages already created and held in __n4fcdf216cded4d1ebcf4b029 are touched. A name
+        ''' Only pages already created and held in CreatedPages are touched. A name
         ''' that was never created or has been removed is ignored.
         ''' </summary>
         Private Sub SetViewEnabled(ByVal name As String, ByVal isEnabled As Boolean)
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).IsLoaded = isEnabled
+                CType(Me.CreatedPages(name), WizardPageBase).IsLoaded = isEnabled
 
             End If
 
@@ -305,7 +305,7 @@ Namespace App.ExportTasks
         End Sub
 
         ''' <summary>
-        ''' Drops the page from the order and from __n4fcdf216cded4d1ebcf4b029 before disposing it,
+        ''' Drops the page from the order and from CreatedPages before disposing it,
         ''' so the disposed instance can no longer be reached by name. Either step is skipped if the
         ''' name is absent.
         ''' </summary>
@@ -319,10 +319,10 @@ Namespace App.ExportTasks
 
             End If
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                Dim view As WizardPageBase = Me.__n4fcdf216cded4d1ebcf4b029(name)
-                Me.__n4fcdf216cded4d1ebcf4b029.Remove(name)
+                Dim view As WizardPageBase = Me.CreatedPages(name)
+                Me.CreatedPages.Remove(name)
                 view.Dispose()
 
             End If
@@ -651,14 +651,14 @@ Namespace App.ExportTasks
 #Region " Methods "
 
         ''' <summary>
-        ''' Only pages already created and held in __n4fcdf216cded4d1ebcf4b029 are touched. Names
+        ''' Only pages already created and held in CreatedPages are touched. Names
         ''' never created or already removed are ignored.
         ''' </summary>
         Private Sub SetViewEnabled(ByVal name As String, ByVal isEnabled As Boolean)
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).IsLoaded = isEnabled
+                CType(Me.CreatedPages(name), WizardPageBase).IsLoaded = isEnabled
 
             End If
 
@@ -685,7 +685,7 @@ Namespace App.ExportTasks
         End Sub
 
         ''' <summary>
-        ''' Drops the page from the order and from __n4fcdf216cded4d1ebcf4b029 before disposing it,
+        ''' Drops the page from the order and from CreatedPages before disposing it,
         ''' so the disposed instance can no longer be reached by name. Either step is skipped if the
         ''' name is absent.
         ''' </summary>
@@ -697,10 +697,10 @@ Namespace App.ExportTasks
 
             End If
 
-            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+            If Me.CreatedPages.ContainsKey(name) Then
 
-                Dim view As WizardPageBase = Me.__n4fcdf216cded4d1ebcf4b029(name)
-                Me.__n4fcdf216cded4d1ebcf4b029.Remove(name)
+                Dim view As WizardPageBase = Me.CreatedPages(name)
+                Me.CreatedPages.Remove(name)
                 view.Dispose()
 
             End If
