@@ -86,7 +86,7 @@ Public MustInherit Class ExportViewBase
 
     Public Property FirstLoad() As Boolean
 
-    Protected Sub __n0fd4403a1edd3cd6b0ac28e1(ByVal value As Boolean)
+    Protected Sub SetFirstLoad(ByVal value As Boolean)
         FirstLoad = value
     End Sub
 

@@ -21,7 +21,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Sub New(ByVal containerControl As Panel, ByVal settings As TaskSettings)
             MyBase.New(containerControl)
-            Me.__n0fd4403a1edd3cd6b0ac28e1(True)
+            Me.SetFirstLoad(True)
             Me.m_taskSettings = settings
         End Sub
 
@@ -353,7 +353,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Sub New(ByVal containerControl As Panel, ByVal settings As TaskSettings)
             MyBase.New(containerControl)
-            Me.__n0fd4403a1edd3cd6b0ac28e1(True)
+            Me.SetFirstLoad(True)
             Me.m_taskSettings = settings
         End Sub
 
