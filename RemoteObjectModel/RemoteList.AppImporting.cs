@@ -7,7 +7,7 @@ namespace __n9571a7e38acef1757c493517
     {
         /// <summary>The internal name of the list's field of that (display or internal) name; the name itself when the
         /// list has no such field.</summary>
-        public string __nf5bb058c85b013f27350c177(string name)
+        public string GetFieldInternalName(string name)
         {
             RemoteListField field = GetListFields().__ne4c57ab5376b93f4b1464415(name);
             return field != null ? field.GetInternalName() : name;

@@ -1691,7 +1691,7 @@ namespace App.Importing
 
         /// <summary>
         /// The first five entries map to fixed strings. The rest look the name up through
-        /// libraryIdentity.__nf5bb058c85b013f27350c177, so they need a non-null libraryIdentity and their result
+        /// libraryIdentity.GetFieldInternalName, so they need a non-null libraryIdentity and their result
         /// depends on that library. Unlisted names come back unchanged, and all comparisons are
         /// ordinal and case-sensitive.
         /// </summary>
@@ -1704,24 +1704,24 @@ namespace App.Importing
             else if (string.Equals(name, ImportMessages.auu())) target = ImportMessages.avr();
             else if (string.Equals(name, ImportMessages.auv())) target = ImportMessages.avs();
             else if (string.Equals(name, ImportMessages.auw())) target = ImportMessages.avt();
-            else if (string.Equals(name, ImportMessages.aux())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.aux());
-            else if (string.Equals(name, ImportMessages.auy())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.auy());
-            else if (string.Equals(name, ImportMessages.auz())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.auz());
-            else if (string.Equals(name, ImportMessages.ava())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.ava());
-            else if (string.Equals(name, ImportMessages.avb())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avb());
-            else if (string.Equals(name, ImportMessages.avc())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avc());
-            else if (string.Equals(name, ImportMessages.avd())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avd());
-            else if (string.Equals(name, ImportMessages.ave())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.ave());
-            else if (string.Equals(name, ImportMessages.avf())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avf());
-            else if (string.Equals(name, ImportMessages.avg())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avg());
-            else if (string.Equals(name, ImportMessages.avh())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avh());
-            else if (string.Equals(name, ImportMessages.avi())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avi());
-            else if (string.Equals(name, ImportMessages.avj())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avj());
-            else if (string.Equals(name, ImportMessages.avk())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avk());
-            else if (string.Equals(name, ImportMessages.avl())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avl());
-            else if (string.Equals(name, ImportMessages.avm())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avm());
-            else if (string.Equals(name, ImportMessages.avn())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avn());
-            else if (string.Equals(name, ImportMessages.avo())) target = libraryIdentity.__nf5bb058c85b013f27350c177(ImportMessages.avo());
+            else if (string.Equals(name, ImportMessages.aux())) target = libraryIdentity.GetFieldInternalName(ImportMessages.aux());
+            else if (string.Equals(name, ImportMessages.auy())) target = libraryIdentity.GetFieldInternalName(ImportMessages.auy());
+            else if (string.Equals(name, ImportMessages.auz())) target = libraryIdentity.GetFieldInternalName(ImportMessages.auz());
+            else if (string.Equals(name, ImportMessages.ava())) target = libraryIdentity.GetFieldInternalName(ImportMessages.ava());
+            else if (string.Equals(name, ImportMessages.avb())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avb());
+            else if (string.Equals(name, ImportMessages.avc())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avc());
+            else if (string.Equals(name, ImportMessages.avd())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avd());
+            else if (string.Equals(name, ImportMessages.ave())) target = libraryIdentity.GetFieldInternalName(ImportMessages.ave());
+            else if (string.Equals(name, ImportMessages.avf())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avf());
+            else if (string.Equals(name, ImportMessages.avg())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avg());
+            else if (string.Equals(name, ImportMessages.avh())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avh());
+            else if (string.Equals(name, ImportMessages.avi())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avi());
+            else if (string.Equals(name, ImportMessages.avj())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avj());
+            else if (string.Equals(name, ImportMessages.avk())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avk());
+            else if (string.Equals(name, ImportMessages.avl())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avl());
+            else if (string.Equals(name, ImportMessages.avm())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avm());
+            else if (string.Equals(name, ImportMessages.avn())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avn());
+            else if (string.Equals(name, ImportMessages.avo())) target = libraryIdentity.GetFieldInternalName(ImportMessages.avo());
 
 
             return target;
