@@ -141,7 +141,7 @@ namespace __n9571a7e38acef1757c493517
                 }
 
                 /// <summary>The term's id.</summary>
-                public string __na5a7f92bde307a501b3db89f
+                public string RecordId
                 {
                     get { return id; }
                 }

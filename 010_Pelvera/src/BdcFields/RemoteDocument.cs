@@ -893,7 +893,7 @@ namespace BdcFields
 
                                 if (termRecord != null)
                                 {
-                                    displayValue = termRecord.GBuv3 + ResourceStrings.ь() + termRecord.__na5a7f92bde307a501b3db89f;
+                                    displayValue = termRecord.GBuv3 + ResourceStrings.ь() + termRecord.RecordId;
                                     // On this path termId is never set, so the id part is always
                                     // -1. The field is therefore always recorded in
                                     // unresolvedFields.
@@ -1095,8 +1095,8 @@ namespace BdcFields
 
                                         if (termRecord != null)
                                         {
-                                            displayValue += termRecord.GBuv3 + ResourceStrings.ь() + termRecord.__na5a7f92bde307a501b3db89f + ResourceStrings.λ();
-                                            termValue = termValue + termId + ResourceStrings.arw() + termRecord.GBuv3 + ResourceStrings.ь() + termRecord.__na5a7f92bde307a501b3db89f + ResourceStrings.arw();
+                                            displayValue += termRecord.GBuv3 + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.λ();
+                                            termValue = termValue + termId + ResourceStrings.arw() + termRecord.GBuv3 + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.arw();
                                             if (String.IsNullOrEmpty(termValue))
                                                 value = termsText;
                                             else
@@ -1454,7 +1454,7 @@ namespace BdcFields
                             remainingPath = String.Join(ResourceStrings.ь(), parts, level, parts.Length - level);
                             break;
                         }
-                        parentId = existing.__na5a7f92bde307a501b3db89f;
+                        parentId = existing.RecordId;
                         result = existing;
                     }
                     catch (Exception ex)

@@ -101,7 +101,7 @@ namespace ListExport
 						// Po2RZZ may set result through the ref argument. A non-empty result makes
 						// the method log it and return h below, dropping the replacement made
 						// here.
-						e = e.Replace(a.ExportStrings.btl(), s.Po2RZZ(propertyMapping.__na5a7f92bde307a501b3db89f, h, ref result));
+						e = e.Replace(a.ExportStrings.btl(), s.Po2RZZ(propertyMapping.RecordId, h, ref result));
 					}
 					else
 					{
@@ -127,7 +127,7 @@ namespace ListExport
 					var propertyMapping2 = s.SM2ZYZ(h);
 					if (propertyMapping2 != null)
 					{
-						e = e.Replace(a.ExportStrings.bto(), propertyMapping2.__na5a7f92bde307a501b3db89f);
+						e = e.Replace(a.ExportStrings.bto(), propertyMapping2.RecordId);
 					}
 					else
 					{

@@ -196,7 +196,7 @@ namespace ListUpdaterEngine
 							}
 							else
 							{
-								termGuid = existingTerm.__na5a7f92bde307a501b3db89f;
+								termGuid = existingTerm.RecordId;
 								// The parent is updated together with termGuid, so the two always
 								// describe the same existing term.
 								parentTermGuid = existingTerm.GBuv3;

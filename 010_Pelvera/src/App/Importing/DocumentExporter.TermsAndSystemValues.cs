@@ -184,7 +184,7 @@ namespace App.Importing
                                                                pathTerms.Length - i);
                             break;
                         }
-                        currentTermId = term.__na5a7f92bde307a501b3db89f;
+                        currentTermId = term.RecordId;
                         // The set id of the deepest found level goes with its term id. If no level
                         // was found, both stay at their starting values: an empty Guid and an
                         // empty set id.
