@@ -135,7 +135,7 @@ namespace __n9571a7e38acef1757c493517
                 }
 
                 /// <summary>The term's label.</summary>
-                public string GBuv3
+                public string RecordLabel
                 {
                     get { return label; }
                 }

@@ -893,7 +893,7 @@ namespace BdcFields
 
                                 if (termRecord != null)
                                 {
-                                    displayValue = termRecord.GBuv3 + ResourceStrings.ь() + termRecord.RecordId;
+                                    displayValue = termRecord.RecordLabel + ResourceStrings.ь() + termRecord.RecordId;
                                     // On this path termId is never set, so the id part is always
                                     // -1. The field is therefore always recorded in
                                     // unresolvedFields.
@@ -1095,8 +1095,8 @@ namespace BdcFields
 
                                         if (termRecord != null)
                                         {
-                                            displayValue += termRecord.GBuv3 + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.λ();
-                                            termValue = termValue + termId + ResourceStrings.arw() + termRecord.GBuv3 + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.arw();
+                                            displayValue += termRecord.RecordLabel + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.λ();
+                                            termValue = termValue + termId + ResourceStrings.arw() + termRecord.RecordLabel + ResourceStrings.ь() + termRecord.RecordId + ResourceStrings.arw();
                                             if (String.IsNullOrEmpty(termValue))
                                                 value = termsText;
                                             else

@@ -1043,7 +1043,7 @@ namespace BdcFields
 
                             if (record != null)
                             {
-                                displayValue = string.Concat(record.GBuv3, ResourceStrings.ь(), record.RecordId);
+                                displayValue = string.Concat(record.RecordLabel, ResourceStrings.ь(), record.RecordId);
                                 // termWssId is never assigned in this branch, so it is always -1
                                 // here. A term found through ResolverState therefore always adds
                                 // its field to UnresolvedFields.
@@ -1235,10 +1235,10 @@ namespace BdcFields
 
                                     if (record != null)
                                     {
-                                        displayValue += record.GBuv3 + ResourceStrings.ь() + record.RecordId + ResourceStrings.λ();
+                                        displayValue += record.RecordLabel + ResourceStrings.ь() + record.RecordId + ResourceStrings.λ();
                                         // termsWssId is not parsed in this branch, so every entry
                                         // is written with the -1 id left from its declaration.
-                                        termValue = termValue + termsWssId + ResourceStrings.arw() + record.GBuv3 + ResourceStrings.ь() + record.RecordId + ResourceStrings.arw();
+                                        termValue = termValue + termsWssId + ResourceStrings.arw() + record.RecordLabel + ResourceStrings.ь() + record.RecordId + ResourceStrings.arw();
 
                                         if (string.IsNullOrEmpty(termValue))
                                         {

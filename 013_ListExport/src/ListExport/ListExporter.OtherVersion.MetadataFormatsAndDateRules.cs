@@ -152,7 +152,7 @@ namespace ListExport
 					var propertyMapping3 = s.SM2ZYZ(h);
 					if (propertyMapping3 != null)
 					{
-						e = e.Replace(a.ExportStrings.btq(), propertyMapping3.GBuv3);
+						e = e.Replace(a.ExportStrings.btq(), propertyMapping3.RecordLabel);
 					}
 					else
 					{

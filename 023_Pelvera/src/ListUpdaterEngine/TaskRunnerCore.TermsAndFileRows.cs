@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
 								termGuid = existingTerm.RecordId;
 								// The parent is updated together with termGuid, so the two always
 								// describe the same existing term.
-								parentTermGuid = existingTerm.GBuv3;
+								parentTermGuid = existingTerm.RecordLabel;
 							}
 						}
 						catch (Exception ex)

@@ -86,7 +86,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                         if ((object)term != null) {
-                            termValue = string.Concat(term.GBuv3, u.apc(), term.RecordId);
+                            termValue = string.Concat(term.RecordLabel, u.apc(), term.RecordId);
                             lookupValue = string.Concat(wssId, u.ajs(), termValue);
                         } else if (string.IsNullOrEmpty(error)) {
                             notFound = trimmed;
@@ -199,8 +199,8 @@ namespace ListUpdaterEngine {
                                 // The separator is placed before every term except the first. That
                                 // way termValue carries no trailing separator, unlike the other
                                 // multi-value branch.
-                                termValue = string.Concat(termValue, string.Format(u.aqb(), (object)(string.IsNullOrWhiteSpace(termValue) ? "" : u.akt()), (object)term.GBuv3, (object)term.RecordId));
-                                lookupValue = string.Concat(lookupValue, string.Format(u.aqc(), new object[] { string.IsNullOrWhiteSpace(lookupValue) ? "" : u.ajs(), wssId, term.GBuv3, term.RecordId }));
+                                termValue = string.Concat(termValue, string.Format(u.aqb(), (object)(string.IsNullOrWhiteSpace(termValue) ? "" : u.akt()), (object)term.RecordLabel, (object)term.RecordId));
+                                lookupValue = string.Concat(lookupValue, string.Format(u.aqc(), new object[] { string.IsNullOrWhiteSpace(lookupValue) ? "" : u.ajs(), wssId, term.RecordLabel, term.RecordId }));
                             } else if (string.IsNullOrEmpty(error)) {
                                 notFound = string.Concat(notFound, label, u.akt());
                             }

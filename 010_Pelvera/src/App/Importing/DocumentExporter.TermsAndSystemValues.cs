@@ -188,7 +188,7 @@ namespace App.Importing
                         // The set id of the deepest found level goes with its term id. If no level
                         // was found, both stay at their starting values: an empty Guid and an
                         // empty set id.
-                        currentSetId = term.GBuv3;
+                        currentSetId = term.RecordLabel;
                     }
                     catch (Exception ex)
                     {
