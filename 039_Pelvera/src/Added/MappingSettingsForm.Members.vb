@@ -348,7 +348,7 @@ Namespace CollectionModel
         End Function
 
         ''' <summary>Hands the connected site's lists to the collector (GetLists).</summary>
-        Public Sub __n0b962b8715ea7f0ad902a6ee(ByVal requestType As Pelvera.SharePoint.Remoting.RequestManagement.RequestType, ByVal collector As CollectorBase, ByVal includeAll As Boolean, ByVal filter As String)
+        Public Sub SendRequest(ByVal requestType As Pelvera.SharePoint.Remoting.RequestManagement.RequestType, ByVal collector As CollectorBase, ByVal includeAll As Boolean, ByVal filter As String)
             If connectedSite Is Nothing OrElse requestType <> Pelvera.SharePoint.Remoting.RequestManagement.RequestType.GetLists Then Return
             For Each list As Pelvera.SharePoint.Remoting.SPList In connectedSite.Lists()
                 collector.OnCollect(New ItemCollectResult(list.Title, connectedSite.Url, ItemCollectResult.MemberType.OtherMember))

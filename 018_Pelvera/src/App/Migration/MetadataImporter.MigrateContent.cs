@@ -71,7 +71,7 @@ namespace App.Migration
                         // above while it runs.
                         request = new MigrationRequest<FileExportHandler>(this, source, path, target, progress);
                         RequestType rqType = RequestType.ExportDocument;
-                        ClientContextFactory.__n0b962b8715ea7f0ad902a6ee(rqType, request, false, "");
+                        ClientContextFactory.SendRequest(rqType, request, false, "");
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
@@ -136,7 +136,7 @@ namespace App.Migration
                     {
                         request = new MigrationRequest<FolderExportHandler>(this, source, path, target, progress);
                         RequestType rqType = RequestType.MigrateFolders;
-                        ClientContextFactory.__n0b962b8715ea7f0ad902a6ee(rqType, request, false, "");
+                        ClientContextFactory.SendRequest(rqType, request, false, "");
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
@@ -197,7 +197,7 @@ namespace App.Migration
                     {
                         request = new MigrationRequest<ItemExportHandler>(this, source, path, target, progress);
                         RequestType rqType = RequestType.ExportDocument;
-                        ClientContextFactory.__n0b962b8715ea7f0ad902a6ee(rqType, request, false, "");
+                        ClientContextFactory.SendRequest(rqType, request, false, "");
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {

@@ -762,7 +762,7 @@ namespace Pelvera.SPListX.Exporting
 
                         ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.__n35486bd99d56c30be7b46863(),
                                                                  ossQuery, searchService.__ne4e49f9f48beede450bd055a());
-                        sapWrapper.__n0b962b8715ea7f0ad902a6ee(RequestType.Search, requestHandler, false);
+                        sapWrapper.SendRequest(RequestType.Search, requestHandler, false);
                         // totalRows and the page count come from the query after the request
                         // handler has run the search synchronously.
                         totalRows = System.Convert.ToInt32(ossQuery.__nf39aa3e85a3b7f8f08a00fcd());
@@ -807,7 +807,7 @@ namespace Pelvera.SPListX.Exporting
 
                             ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.__n35486bd99d56c30be7b46863(),
                                                                      fastQuery, searchService.__ne4e49f9f48beede450bd055a());
-                            sapWrapper.__n0b962b8715ea7f0ad902a6ee(RequestType.Search, requestHandler, false);
+                            sapWrapper.SendRequest(RequestType.Search, requestHandler, false);
                             totalRows = System.Convert.ToInt32(fastQuery.__nf39aa3e85a3b7f8f08a00fcd());
                             searchStatusMessage = fastQuery.__n3fdbfa986b86b4011d45958d();
                             numberOfrows = System.Convert.ToInt32(fastQuery.__nf39aa3e85a3b7f8f08a00fcd()) / System.Convert.ToInt32(allScopes.SearchRuleSettings.RowLimit);

@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting {
                 try {
                     try {
                         itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
-                        hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
+                        hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
                     }
@@ -597,7 +597,7 @@ namespace Pelvera.SPListX.Exporting {
                     try {
                         try {
                             rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
-                            hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
+                            hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
@@ -647,7 +647,7 @@ namespace Pelvera.SPListX.Exporting {
                 try {
                     try {
                         folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
-                        hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
+                        hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     } catch (System.Exception ex) {

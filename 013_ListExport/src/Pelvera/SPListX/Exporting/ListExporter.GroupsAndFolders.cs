@@ -608,7 +608,7 @@ namespace Pelvera.SPListX.Exporting
                                 try
                                 {
                                     itemRequest = new ListExporter.j(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
-                                    fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, itemRequest, false);
+                                    fy.SendRequest(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
                                 {
@@ -647,7 +647,7 @@ namespace Pelvera.SPListX.Exporting
                                 try
                                 {
                                     alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
-                                    fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, alternateItemRequest, false);
+                                    fy.SendRequest(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
@@ -692,7 +692,7 @@ namespace Pelvera.SPListX.Exporting
                             try
                             {
                                 folderRequest = new ListExporter.k(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
-                                fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportFolders, folderRequest, false);
+                                fy.SendRequest(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {

@@ -642,7 +642,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 itemsRequest = new ListCollector<t>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
-                                hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
+                                hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
                             catch (Exception exc)
                             {
@@ -702,7 +702,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 userItemsRequest = new ListCollector<p>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
-                                hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
+                                hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException e)
                             {
@@ -777,7 +777,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                 currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
-                            hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
+                            hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
