@@ -206,7 +206,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>For a dependent lookup field: the internal name of the lookup field it belongs to.</summary>
-        public string __n33dd9be01c7f2c7e64f0c2fe()
+        public string GetFieldRef()
         {
             return _field.FieldRef;
         }

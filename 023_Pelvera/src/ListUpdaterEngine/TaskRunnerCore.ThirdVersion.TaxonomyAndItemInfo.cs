@@ -67,7 +67,7 @@ namespace ListUpdaterEngine {
                                 // the second field name. If the first write throws, the second is
                                 // skipped and the failure is only logged, not returned.
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
@@ -100,7 +100,7 @@ namespace ListUpdaterEngine {
                                     fo.Add(field);
                                 }
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
@@ -167,7 +167,7 @@ namespace ListUpdaterEngine {
                                     fo.Add(field);
                                 }
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
@@ -211,7 +211,7 @@ namespace ListUpdaterEngine {
                                     fo.Add(field);
                                 }
                                 id(listItem, field.GetInternalName(), lookupValue);
-                                id(listItem, field.__n33dd9be01c7f2c7e64f0c2fe(), termValue);
+                                id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
                                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }

@@ -166,14 +166,14 @@ namespace App.Importing
                                             select new ColumnPair<DataColumn, CacheKey>(theColumn, listField);
 
                                         // A field whose GetInternalName() equals
-                                        // __n33dd9be01c7f2c7e64f0c2fe() has its GetInternalName() recorded
+                                        // GetFieldRef() has its GetInternalName() recorded
                                         // here, before the unmappedItems check for the same field, so that
                                         // check then excludes it. List.Contains uses ordinal,
                                         // case-sensitive equality, so names that differ only in
                                         // case are treated as different.
                                         if (
                                             listField.GetInternalName() ==
-                                                listField.__n33dd9be01c7f2c7e64f0c2fe()
+                                                listField.GetFieldRef()
                                                 &&
                                                 !processedNames.Contains(
                                                     listField.GetInternalName()
@@ -417,7 +417,7 @@ namespace App.Importing
                                                 .GetInternalName()
                                                 ==
                                             listField
-                                                .__n33dd9be01c7f2c7e64f0c2fe()
+                                                .GetFieldRef()
                                             &&
                                             !processedNames.Contains(
                                                 listField
@@ -669,7 +669,7 @@ namespace App.Importing
                                         listField
                                             .GetInternalName() ==
                                             listField
-                                                .__n33dd9be01c7f2c7e64f0c2fe()
+                                                .GetFieldRef()
                                             &&
                                             !processedNames.Contains(
                                                 listField
@@ -840,7 +840,7 @@ namespace App.Importing
                                             listField
                                                 .GetInternalName() ==
                                                 listField
-                                                    .__n33dd9be01c7f2c7e64f0c2fe()
+                                                    .GetFieldRef()
                                                 &&
                                                 !processedNames.Contains(
                                                     listField
@@ -1232,7 +1232,7 @@ namespace App.Importing
                                                 .GetInternalName()
                                                 ==
                                             listField
-                                                .__n33dd9be01c7f2c7e64f0c2fe()
+                                                .GetFieldRef()
                                             &&
                                             !processedNames.Contains(
                                                 listField

@@ -167,7 +167,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         /// <summary>
         /// First the candidate fields are collected from both lists. Then a candidate is kept only
-        /// when its GetInternalName() equals the __n33dd9be01c7f2c7e64f0c2fe() value of some field in either
+        /// when its GetInternalName() equals the GetFieldRef() value of some field in either
         /// list. The two fixed names below are then added directly when they exist.
         /// </summary>
         private void PrepareTaxonomyHiddenNoteFields()
@@ -196,12 +196,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     foreach (IContentTypeField sField in _sourceList.GetListFields())
                     {
-                        if (ctField.GetInternalName() == sField.__n33dd9be01c7f2c7e64f0c2fe())
+                        if (ctField.GetInternalName() == sField.GetFieldRef())
                             _taxonomyHiddenNoteFields.Add(ctField);
                     }
                     foreach (IContentTypeField dField in _destinationList.GetListFields())
                     {
-                        if (ctField.GetInternalName() == dField.__n33dd9be01c7f2c7e64f0c2fe())
+                        if (ctField.GetInternalName() == dField.GetFieldRef())
                             _taxonomyHiddenNoteFields.Add(ctField);
                     }
                 }

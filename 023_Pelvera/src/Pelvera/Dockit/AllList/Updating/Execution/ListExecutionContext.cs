@@ -705,7 +705,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                         // A gathered field is added once for every destination field whose value
                         // matches its own. It can appear in LookupFields several times, or not at
                         // all.
-                        if (item.GetInternalName() == item2.__n33dd9be01c7f2c7e64f0c2fe())
+                        if (item.GetInternalName() == item2.GetFieldRef())
                         {
                             rg.Add(item);
                         }
