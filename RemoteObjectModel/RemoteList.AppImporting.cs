@@ -17,7 +17,7 @@ namespace __n9571a7e38acef1757c493517
     public partial class RemoteListField
     {
         /// <summary>True when the field must hold a value (023's updater reads it as isRequired).</summary>
-        public bool __nebf296fcac8fda7c76028b0c()
+        public bool IsValueRequired()
         {
             return IsRequired();
         }

@@ -436,7 +436,7 @@ namespace ListUpdaterEngine
                         // A choice value counts as empty after removing every u.ajs() and
                         // trimming. It counts as missing only when the field has no default
                         // (GetDefaultValue empty).
-                        if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.GetDefaultValue() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
+                        if (isContentTypeField && (((this.fw == null) ? field.IsValueRequired() : true) && ((field.GetDefaultValue() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
                         {
                             requiredValueMissing = true;
                             messages.AppendLine(u.zh() + field.GetDisplayName() + u.ajt());
@@ -453,7 +453,7 @@ namespace ListUpdaterEngine
                     {
                         if (isContentTypeField)
                         {
-                            bool isRequired = (this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+                            bool isRequired = (this.fw == null) ? field.IsValueRequired() : true;
                             if ((isRequired && (field.GetDefaultValue() == string.Empty)) && (fieldValue == string.Empty))
                             {
                                 requiredValueMissing = true;

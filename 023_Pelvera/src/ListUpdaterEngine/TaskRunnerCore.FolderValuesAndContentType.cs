@@ -452,7 +452,7 @@ namespace ListUpdaterEngine
 
 					if (isContentTypeField)
 					{
-						bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+						bool isRequired = (gu == null) ? field.IsValueRequired() : true;
 
 						// A field with a non-empty GetDefaultValue value is never reported as missing.
 						if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue.Replace(b.y.adj(), "").Trim() == string.Empty)
@@ -471,7 +471,7 @@ namespace ListUpdaterEngine
 					{
 						if (isContentTypeField)
 						{
-							bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+							bool isRequired = (gu == null) ? field.IsValueRequired() : true;
 
 							if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue == string.Empty)
 							{

@@ -1024,7 +1024,7 @@ namespace ListUpdaterEngine
                         // the same filter FillRuleRow uses.
                         if (field.q4CKF())
                         {
-                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.GetFieldTypeName(), true, field.__nebf296fcac8fda7c76028b0c());
+                            gu.AddLibraryColumnRow(librowItem, field.GetDisplayName(), field.GetFieldTypeName(), true, field.IsValueRequired());
                         }
                     }
                 }
@@ -1072,7 +1072,7 @@ namespace ListUpdaterEngine
                                 cabitem = fp.lzLcFZ[item];
                                 if (cabitem != null)
                                 {
-                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.GetFieldTypeName(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
+                                    _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.GetFieldTypeName(), true, cabitem.IsValueRequired(), 1);
                                 }
                                 else
                                 {

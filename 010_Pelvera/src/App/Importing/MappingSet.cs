@@ -355,7 +355,7 @@ namespace App.Importing
 
 
                                         // A field enters unmappedItems only when all of these hold:
-                                        // __nebf296fcac8fda7c76028b0c() is true, its GetInternalName() is
+                                        // IsValueRequired() is true, its GetInternalName() is
                                         // not a reserved name (ignoring case), it is not in aeg,
                                         // its GetInternalName() is not in processedNames, and it is not
                                         // listed already. This check must come after the aeg and
@@ -363,7 +363,7 @@ namespace App.Importing
                                         // fields would also be reported as unmapped.
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
@@ -527,7 +527,7 @@ namespace App.Importing
 
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
@@ -779,7 +779,7 @@ namespace App.Importing
 
                                     if (
                                         listField
-                                            .__nebf296fcac8fda7c76028b0c()
+                                            .IsValueRequired()
                                         &&
                                         !System.Linq.Enumerable.Contains(
                                             reservedNames,
@@ -1180,7 +1180,7 @@ namespace App.Importing
                                         // mapped field is kept out of unmappedItems.
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
@@ -1505,7 +1505,7 @@ namespace App.Importing
 
                                         if (
                                             listField
-                                                .__nebf296fcac8fda7c76028b0c()
+                                                .IsValueRequired()
                                             &&
                                             !System.Linq.Enumerable.Contains(
                                                 reservedNames,
