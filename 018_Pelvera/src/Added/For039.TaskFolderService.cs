@@ -26,7 +26,7 @@ namespace Pelvera.XPlica.Exporting.Model
         }
 
         /// <summary>GetDestinationConnection: as Mr5LDZ, no connection is open (null).</summary>
-        public IDisposable __nf18de5a3aba2e245b67f739d()
+        public IDisposable DestinationConnection()
         {
             return null;
         }

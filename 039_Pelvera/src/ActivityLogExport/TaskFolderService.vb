@@ -91,8 +91,8 @@ Public Class TaskFolderService
             If ltaskSettings.Mr5LDZ() IsNot Nothing Then
                ltaskSettings.Mr5LDZ().Dispose()
             End If
-            If ltaskSettings.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-               ltaskSettings.__nf18de5a3aba2e245b67f739d().Dispose()
+            If ltaskSettings.DestinationConnection() IsNot Nothing Then
+               ltaskSettings.DestinationConnection().Dispose()
             End If
             ltaskSettings = Nothing
          End If
@@ -141,15 +141,15 @@ Public Class TaskFolderService
                   ' This Finally block also runs on Exit For and Continue For, so each loaded task
                   ' is released before the next folder is read.
                   If (lTask IsNot Nothing) Then
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
                      If lTask.Mr5LDZ() IsNot Nothing Then
                         lTask.Mr5LDZ().Dispose()
                      End If
 
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
                      lTask = Nothing
                   End If
@@ -211,8 +211,8 @@ Public Class TaskFolderService
                      If lTask.Mr5LDZ() IsNot Nothing Then
                         lTask.Mr5LDZ().Dispose()
                      End If
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
                      lTask = Nothing
                   End If
@@ -327,8 +327,8 @@ Public Class TaskFolderService
                      If lTask.Mr5LDZ() IsNot Nothing Then
                         lTask.Mr5LDZ().Dispose()
                      End If
-                     If lTask.__nf18de5a3aba2e245b67f739d() IsNot Nothing Then
-                        lTask.__nf18de5a3aba2e245b67f739d().Dispose()
+                     If lTask.DestinationConnection() IsNot Nothing Then
+                        lTask.DestinationConnection().Dispose()
                      End If
                      lTask = Nothing
                   End If
