@@ -15,7 +15,7 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>A field of a list by its title (V5SPPZ) and name.</summary>
-    public class __n0767a9efde960dde83b429fe
+    public class NamedField
     {
         public string V5SPPZ;
         public string __ne4a280d20f0fb19bff4121a7;

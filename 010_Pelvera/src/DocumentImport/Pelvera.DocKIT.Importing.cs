@@ -581,7 +581,7 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesName(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
+			public bool MatchesName(__n9571a7e38acef1757c493517.NamedField field)
 			{
 				// Ordinal, case-sensitive comparison, unlike the title and name filters below.
 				return string.Equals(field.__ne4a280d20f0fb19bff4121a7, Column.GetDisplayName());
@@ -594,7 +594,7 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesTitle(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
+			public bool MatchesTitle(__n9571a7e38acef1757c493517.NamedField field)
 			{
 				// Invariant culture and case-insensitive, so a title differing only in case still
 				// matches.
@@ -613,7 +613,7 @@ namespace DocumentImport
 				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
-			public bool MatchesSecondValue(__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe field)
+			public bool MatchesSecondValue(__n9571a7e38acef1757c493517.NamedField field)
 			{
 				return string.Equals(field.V5SPPZ, name, StringComparison.InvariantCultureIgnoreCase);
 			}

@@ -10,7 +10,7 @@ namespace App.Importing
 {
     public partial class SyncRequest
     {
-        private __n0767a9efde960dde83b429fe[] po, pp;
+        private NamedField[] po, pp;
         private ImportContext pq;
         private Dictionary<CacheKey, StringCollection> pr;
     }

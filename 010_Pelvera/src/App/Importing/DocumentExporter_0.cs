@@ -708,7 +708,7 @@ namespace App.Importing
 			__n9571a7e38acef1757c493517.ContentItem lstObj = null;
 			__n9571a7e38acef1757c493517.FileIdentity identity = null;
 			ItemInfo errorLog = null;
-			__n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] fbrTblRow = null;
+			__n9571a7e38acef1757c493517.NamedField[] fbrTblRow = null;
 			try
 			{
 				migObj = request;

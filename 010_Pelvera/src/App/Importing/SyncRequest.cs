@@ -35,12 +35,12 @@ namespace App.Importing
             get { return pq; }
             set { pq = value; }
         }
-        public __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] Entries
+        public __n9571a7e38acef1757c493517.NamedField[] Entries
         {
             get { return po; }
             set { po = value; }
         }
-        public __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] Sources
+        public __n9571a7e38acef1757c493517.NamedField[] Sources
         {
             get { return pp; }
             set { pp = value; }
