@@ -17,7 +17,7 @@ Namespace AppHost
 
     Partial Public NotInheritable Class AccountSettingsStore
 
-        Public Shared Function __n1ff9d0622a64dc36dd32f1a3() As String
+        Public Shared Function GetProgramFolder() As String
             Return AppDomain.CurrentDomain.BaseDirectory
         End Function
 

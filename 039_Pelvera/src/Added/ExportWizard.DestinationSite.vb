@@ -27,7 +27,7 @@ Namespace AppHost
         End Function
 
         Public Shared Function GetInstallFolder() As String
-            Return __n1ff9d0622a64dc36dd32f1a3()
+            Return GetProgramFolder()
         End Function
 
         Public Shared Function GetServiceName() As String

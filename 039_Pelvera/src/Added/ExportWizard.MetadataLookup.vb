@@ -12,7 +12,7 @@ Namespace AppHost
 
         ''' <summary>The program folder (the twin page returns the current folder to the startup folder).</summary>
         Public Shared Function GetBaseFolder() As String
-            Return __n1ff9d0622a64dc36dd32f1a3()
+            Return GetProgramFolder()
         End Function
 
     End Class

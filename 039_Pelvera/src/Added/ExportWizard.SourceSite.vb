@@ -36,7 +36,7 @@ Namespace AppHost
 
         ''' <summary>The folder the help topics are opened from.</summary>
         Public Shared Function GetHelpBaseUrl() As String
-            Return __n1ff9d0622a64dc36dd32f1a3()
+            Return GetProgramFolder()
         End Function
 
         ''' <summary>The name of the companion service's pipe host.</summary>

@@ -359,10 +359,10 @@ Partial Friend Class CredentialsPage
         End Try
     End Sub
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As System.EventArgs)
-        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gbt())
+        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gbt())
     End Sub
     Private Sub LinkLabel2_LinkClicked(sender As Object, e As System.EventArgs)
-        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gqi())
+        Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gqi())
     End Sub
     Private Sub SwitchSourceToIntegratedWindows(sender As Object, e As EventArgs)
         sourceProvider = StsProvider.IntegratedWindows

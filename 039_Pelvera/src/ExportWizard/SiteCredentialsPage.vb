@@ -282,7 +282,7 @@ Friend Class SiteCredentialsPage
         Try
             ' Opens the help file. Any failure, such as a missing file or program, shows a message
             ' instead of throwing. Both help icons start hidden.
-            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gwn())
+            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gwn())
 
         Catch
             MessageBox.Show(Strings2.gbu(), Strings2.euc(), MessageBoxButtons.OK)
@@ -291,7 +291,7 @@ Friend Class SiteCredentialsPage
 
     Private Sub DestinationHelpPictureBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationHelpPictureBox.Click
         Try
-            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.__n1ff9d0622a64dc36dd32f1a3() & Strings2.gwn())
+            Process.Start(Strings2.gbs(), AppHost.AccountSettingsStore.GetProgramFolder() & Strings2.gwn())
 
         Catch
             MessageBox.Show(Strings2.gbu(), Strings2.euc(), MessageBoxButtons.OK)
