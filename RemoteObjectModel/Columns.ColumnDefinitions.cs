@@ -167,7 +167,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>Resolves a user's name in the form asked for, through the node's web.</summary>
-        public string __nbfa4b85de1e7b8aef1963cc1(string user, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType queryType)
+        public string ResolveUserName(string user, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType queryType)
         {
             return _web.QueryUserName(user, queryType);
         }

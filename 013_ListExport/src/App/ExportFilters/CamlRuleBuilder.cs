@@ -1235,7 +1235,7 @@ namespace App.ExportFilters {
                     }
                     // UserResolver must be set before any rule on a user field is formatted; a
                     // null resolver throws here, and the catch then returns the encoded value.
-                    return (value = UserResolver.__nbfa4b85de1e7b8aef1963cc1(value, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType.ShortName));
+                    return (value = UserResolver.ResolveUserName(value, Pelvera.SharePoint.Remoting.RequestManagement.UserNameQueryType.ShortName));
                 }
                 if (string.Equals(fieldName, StringTable.Ҳ(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(fieldType, StringTable.ҳ(), StringComparison.InvariantCultureIgnoreCase))
                 {

@@ -344,7 +344,7 @@ namespace Pelvera.SPListX.Exporting
                                     // ppyWz resolves the value as a login name before it is
                                     // quoted. The lookup's result goes into the filter, not the
                                     // user's text.
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(ppyWz.__nbfa4b85de1e7b8aef1963cc1(subRules.Value, UserNameQueryType.LoginName));
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(ppyWz.ResolveUserName(subRules.Value, UserNameQueryType.LoginName));
                                 }
                                 else if (subRules.Type == b.ar.vo())
                                 {

@@ -534,7 +534,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().ResolveUserName(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
@@ -589,7 +589,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
                                 }
-                                hResolvedUserLoginName = sTargetList.GetWeb().__nbfa4b85de1e7b8aef1963cc1(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
+                                hResolvedUserLoginName = sTargetList.GetWeb().ResolveUserName(sColumnValue, Pelvera.Office.SharePoint.Remoting.RequestManagement.UserNameQueryType.ByLogin);
                                 if (string.IsNullOrEmpty(hResolvedUserLoginName)) {
                                     break;
                                 }
