@@ -199,7 +199,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>True for a lookup field, whose values depend on another list.</summary>
-        public bool __n2be1950d2dd4266c5f2a8466()
+        public bool IsLookup()
         {
             string type = _field.Type ?? string.Empty;
             return type.Equals("Lookup", StringComparison.OrdinalIgnoreCase) || type.Equals("LookupMulti", StringComparison.OrdinalIgnoreCase);

@@ -71,7 +71,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>True for a lookup session, which resolves a lookup column's values itself.</summary>
-        public bool __n2be1950d2dd4266c5f2a8466()
+        public bool IsLookup()
         {
             return lookupList != null;
         }

@@ -1726,7 +1726,7 @@ namespace BdcFields
             {
                 if (String.IsNullOrEmpty(field.FieldName) || String.IsNullOrEmpty(field.FieldTypeName))
                     error = ResourceStrings.ј() + field.Title + ResourceStrings.љ();
-                else if (field.ResolverState != null && field.ResolverState.__n2be1950d2dd4266c5f2a8466() == true)
+                else if (field.ResolverState != null && field.ResolverState.IsLookup() == true)
                 {
                     error = field.ResolverState.__nd4c2f137635db0e967dbe7bf(value, ref itemId);
                 }

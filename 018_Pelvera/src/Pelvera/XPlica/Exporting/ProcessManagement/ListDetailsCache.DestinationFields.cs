@@ -157,7 +157,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // The Contains check stops a field from being added twice when several paths
                 // associate it. Contains on a List is a linear scan.
-                if (field.__n2be1950d2dd4266c5f2a8466() && !_localLookupCachingFields.Contains(field))
+                if (field.IsLookup() && !_localLookupCachingFields.Contains(field))
                     _localLookupCachingFields.Add(field);
             }
             catch (Exception ex) { ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.br.aey(), XPlicaListManagement15.br.agh(), ex.Message); }

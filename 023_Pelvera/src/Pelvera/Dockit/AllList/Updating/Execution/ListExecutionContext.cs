@@ -670,7 +670,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
             {
                 // The Contains check keeps each qualifying field in the list only once, even when
                 // several columns map to it.
-                if (field.__n2be1950d2dd4266c5f2a8466() && !rf.Contains(field))
+                if (field.IsLookup() && !rf.Contains(field))
                 {
                     rf.Add(field);
                 }
