@@ -78,7 +78,7 @@ namespace __n9571a7e38acef1757c493517
 
         /// <summary>Sets itemId to the id of the first lookup item whose lookup field equals value; returns the error
         /// text, empty when the query ran (itemId stays as it was when nothing matches).</summary>
-        public string __nd4c2f137635db0e967dbe7bf(string value, ref string itemId)
+        public string FindLookupItemId(string value, ref string itemId)
         {
             try
             {

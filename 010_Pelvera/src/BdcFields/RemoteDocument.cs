@@ -1728,7 +1728,7 @@ namespace BdcFields
                     error = ResourceStrings.ј() + field.Title + ResourceStrings.љ();
                 else if (field.ResolverState != null && field.ResolverState.IsLookup() == true)
                 {
-                    error = field.ResolverState.__nd4c2f137635db0e967dbe7bf(value, ref itemId);
+                    error = field.ResolverState.FindLookupItemId(value, ref itemId);
                 }
                 else
                 {
