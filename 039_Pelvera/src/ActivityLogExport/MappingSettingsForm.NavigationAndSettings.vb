@@ -104,7 +104,7 @@ Partial Public Class MappingSettingsForm
                 ' Default user mappings are created and saved only when the file is absent. An
                 ' existing file is left as it is. The four permission pairs are added before the
                 ' save call.
-                If Not File.Exists(AccountSettingsStore.__nff623e1c74a1cf6fe4b94e07() & Strings2.hzi()) Then
+                If Not File.Exists(AccountSettingsStore.GetPermissionMappingFolder() & Strings2.hzi()) Then
                     userMappings = UserMappingSettings.__n7c6805c69d6f2747d1d935f8(Strings2.dcm(), False, False, True)
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fyj(), Strings2.ddh()))
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fyk(), Strings2.fyl()))

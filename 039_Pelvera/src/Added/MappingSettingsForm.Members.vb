@@ -438,7 +438,7 @@ Namespace AppHost
             Return TaskManagerBase.ListCreationOptionFolderPath
         End Function
 
-        Public Shared Function __nff623e1c74a1cf6fe4b94e07() As String
+        Public Shared Function GetPermissionMappingFolder() As String
             Directory.CreateDirectory(TaskManagerBase.PermissionMappingFolderPath)
             Return TaskManagerBase.PermissionMappingFolderPath & Path.DirectorySeparatorChar
         End Function
