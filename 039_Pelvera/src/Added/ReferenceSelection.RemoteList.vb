@@ -136,7 +136,7 @@ Namespace ReferenceSelection
         End Sub
 
         ''' <summary>The templates' names.</summary>
-        Public Function __nad56baba6db5d957a6d1ec91() As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+        Public Function GetTemplateNames() As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
             Return Profiles()
         End Function
 

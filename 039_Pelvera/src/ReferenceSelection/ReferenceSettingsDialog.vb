@@ -291,7 +291,7 @@ Partial Public Class ReferenceSettingsDialog
 
         Me.TemplateNameComboBox.Items.Clear()
         Dim currentTemplateName As String
-        For Each currentTemplateName In Me.referenceTemplates.__nad56baba6db5d957a6d1ec91()
+        For Each currentTemplateName In Me.referenceTemplates.GetTemplateNames()
             Me.TemplateNameComboBox.Items.Add(currentTemplateName)
         Next
 
