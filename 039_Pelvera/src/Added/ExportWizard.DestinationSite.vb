@@ -56,7 +56,7 @@ Namespace ExportWizard
 
 End Namespace
 
-Namespace __n414d953351baccef18b6b520
+Namespace ServiceChecks
 
     Public NotInheritable Class XPlicaServiceChecker
 

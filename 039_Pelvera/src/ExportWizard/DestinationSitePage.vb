@@ -463,7 +463,7 @@ Partial Public Class DestinationSitePage
                 If dest.GetVersion().GetFamily() = Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown Then
                     _sitesError = Strings2.UnsupportedVersionMessage()
                 Else
-                    hasXPlicaServices = __n414d953351baccef18b6b520.XPlicaServiceChecker.HasXPlicaServices(dest.GetUrl(), dest.GetCredentials(), m_nodeFilter, dest.GetVersion(), serviceMessage)
+                    hasXPlicaServices = ServiceChecks.XPlicaServiceChecker.HasXPlicaServices(dest.GetUrl(), dest.GetCredentials(), m_nodeFilter, dest.GetVersion(), serviceMessage)
                 End If
             Else
                 _sitesError = String.Empty
