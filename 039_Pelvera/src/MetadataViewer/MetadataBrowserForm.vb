@@ -181,7 +181,7 @@ Partial Public Class MetadataBrowserForm
     ''' <summary>
     ''' Handles CancelRequested. The flag stops the row loop at its next row.
     ''' </summary>
-    Private Sub processStatusUpdater_ProBarValUpdate(ByVal sender As Object, ByVal e As __ndfced7533a0044bcdb771667) Handles processStatusUpdater.CancelRequested
+    Private Sub processStatusUpdater_ProBarValUpdate(ByVal sender As Object, ByVal e As CancelRequestEventArgs) Handles processStatusUpdater.CancelRequested
         sortingProcess = True
     End Sub
     ''' <summary>
