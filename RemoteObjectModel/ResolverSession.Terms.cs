@@ -33,7 +33,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The term at the path (its labels from the top of the term set down), or null when a level is missing.</summary>
-        public TermServiceClient.TermRecord SM2ZYZ(string termPath)
+        public TermServiceClient.TermRecord GetTermAtPath(string termPath)
         {
             if (termSet == null)
             {

@@ -872,7 +872,7 @@ namespace BdcFields
                                 TermRecord termRecord;
 
                                 termRecord = null;
-                                termRecord = field.ResolverState.SM2ZYZ(termText);
+                                termRecord = field.ResolverState.GetTermAtPath(termText);
                                 if (termRecord == null && field.AllowsAppend)
                                 {
                                     try
@@ -1074,7 +1074,7 @@ namespace BdcFields
                                         TermRecord termRecord;
 
                                         termRecord = null;
-                                        termRecord = field.ResolverState.SM2ZYZ(term);
+                                        termRecord = field.ResolverState.GetTermAtPath(term);
                                         if (termRecord == null && field.AllowsAppend)
                                         {
                                             try
@@ -1448,7 +1448,7 @@ namespace BdcFields
 
                         currentPath = ResourceStrings.ь() + String.Join(ResourceStrings.ь(), parts, 0, level + 1);
 
-                        TermRecord existing = field.ResolverState.SM2ZYZ(currentPath);
+                        TermRecord existing = field.ResolverState.GetTermAtPath(currentPath);
                         if (existing == null)
                         {
                             remainingPath = String.Join(ResourceStrings.ь(), parts, level, parts.Length - level);

@@ -1022,7 +1022,7 @@ namespace BdcFields
                         else if (field.ResolverState != null)
                         {
                             TermRecord record = null;
-                            record = field.ResolverState.SM2ZYZ(termText);
+                            record = field.ResolverState.GetTermAtPath(termText);
                             if (record == null && field.AllowsAppend)
                             {
                                 try
@@ -1214,7 +1214,7 @@ namespace BdcFields
                                 foreach (string label in labels)
                                 {
                                     TermRecord record = null;
-                                    record = field.ResolverState.SM2ZYZ(label);
+                                    record = field.ResolverState.GetTermAtPath(label);
                                     if (record == null && field.AllowsAppend)
                                     {
                                         try

@@ -95,7 +95,7 @@ namespace ListExport
 					{
 						h = h.Replace(':', '|');
 					}
-					var propertyMapping = s.SM2ZYZ(h);
+					var propertyMapping = s.GetTermAtPath(h);
 					if (propertyMapping != null)
 					{
 						// Po2RZZ may set result through the ref argument. A non-empty result makes
@@ -124,7 +124,7 @@ namespace ListExport
 				}
 				if (e.Contains(a.ExportStrings.bto()))
 				{
-					var propertyMapping2 = s.SM2ZYZ(h);
+					var propertyMapping2 = s.GetTermAtPath(h);
 					if (propertyMapping2 != null)
 					{
 						e = e.Replace(a.ExportStrings.bto(), propertyMapping2.RecordId);
@@ -149,7 +149,7 @@ namespace ListExport
 				}
 				if (e.Contains(a.ExportStrings.btq()))
 				{
-					var propertyMapping3 = s.SM2ZYZ(h);
+					var propertyMapping3 = s.GetTermAtPath(h);
 					if (propertyMapping3 != null)
 					{
 						e = e.Replace(a.ExportStrings.btq(), propertyMapping3.RecordLabel);

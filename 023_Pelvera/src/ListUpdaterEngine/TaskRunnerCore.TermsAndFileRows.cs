@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
 							// This prefix starts with the separator and has no root, unlike
 							// CreateMissingTermPath.
 							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
-							__n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.SM2ZYZ(currentPath);
+							__n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.GetTermAtPath(currentPath);
 							if (existingTerm == null)
 							{
 								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);

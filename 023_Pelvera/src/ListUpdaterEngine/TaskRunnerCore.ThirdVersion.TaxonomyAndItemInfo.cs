@@ -73,7 +73,7 @@ namespace ListUpdaterEngine {
                             }
                         }
                     } else if ((object)field != null) {
-                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(trimmed);
+                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(trimmed);
                         if ((object)term == null && field.AllowsFillIn()) {
                             try {
                                 term = ig(field, trimmed);
@@ -183,7 +183,7 @@ namespace ListUpdaterEngine {
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
-                            __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.SM2ZYZ(label);
+                            __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(label);
                             if ((object)term == null && field.AllowsFillIn()) {
                                 try {
                                     term = ig(field, label);
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine {
                         // Prefixes here start with a bare separator rather than the field's root
                         // value.
                         string partialPath = string.Concat(u.apc(), string.Join(u.apc(), parts, 0, index + 1));
-                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.SM2ZYZ(partialPath);
+                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.GetTermAtPath(partialPath);
                         if ((object)existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
                             break;

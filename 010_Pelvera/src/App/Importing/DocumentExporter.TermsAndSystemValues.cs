@@ -177,7 +177,7 @@ namespace App.Importing
                         // Unlike FindTermByPath, this key is rooted at the separator alone and
                         // does not include the cache id.
                         currentTermPath = ImportMessages.ciy() + string.Join(ImportMessages.ciy(), pathTerms, 0, i + 1);
-                        var term = termCache.SM2ZYZ(currentTermPath);
+                        var term = termCache.GetTermAtPath(currentTermPath);
                         if (term == null)
                         {
                             nonExistingLevelTerm = string.Join(ImportMessages.ciy(), pathTerms, i,
