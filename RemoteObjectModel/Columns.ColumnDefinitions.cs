@@ -72,7 +72,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>This list's column with the internal name of the given one; the given column where the list has none.</summary>
-        public ColumnDefinition FohdxZ(ColumnDefinition column)
+        public ColumnDefinition GetMatchingColumn(ColumnDefinition column)
         {
             foreach (ColumnDefinition own in this)
             {

@@ -47,7 +47,7 @@ namespace ListExport
                 {
                     try
                     {
-                        uu.Add(libraryIdentity.GetListFields().FohdxZ(column));
+                        uu.Add(libraryIdentity.GetListFields().GetMatchingColumn(column));
                         ut[column.GetInternalName()] = column;
                     }
                     catch (Exception ex)
