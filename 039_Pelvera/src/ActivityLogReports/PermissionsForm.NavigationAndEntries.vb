@@ -380,7 +380,7 @@ Partial Public Class PermissionsForm
         ' The column store is reloaded before the dialog opens.
         Me.m_objColumnStore = ColumnStoreManager.__n7c6805c69d6f2747d1d935f8()
         If frmColumnSync.ShowDialog(Me) = DialogResult.OK Then
-            For Each columnName As String In frmColumnSync.idf.Keys
+            For Each columnName As String In frmColumnSync.CheckedColumns.Keys
                 If Not strExistingColumns.Contains(columnName) Then
                     ' Each name is appended followed by ReportStrings.dsz().
                     txtSharepointColumns.AppendText(String.Concat(columnName, ReportStrings.dsz()))

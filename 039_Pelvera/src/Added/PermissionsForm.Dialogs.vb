@@ -84,7 +84,7 @@ Namespace ActivityLogReports
             MyBase.New(isMetadata, userName, password, showLists)
         End Sub
 
-        Public ReadOnly Property idf() As Dictionary(Of String, String)
+        Public ReadOnly Property CheckedColumns() As Dictionary(Of String, String)
             Get
                 Return CheckedLibraries
             End Get
