@@ -402,7 +402,7 @@ Partial Public Class PermissionsForm
 
         If frmColumnSync.ShowDialog(Me) = DialogResult.OK Then
             ' Only the keys of the selected pairs are appended. The values are not used.
-            For Each bind In frmColumnSync.FBTW2Z
+            For Each bind In frmColumnSync.CheckedMetadataColumns
                 If Not strExistingColumns.Contains(bind.Key) Then
                     txtMetadataColumns.AppendText(String.Concat(bind.Key, ReportStrings.dsz()))
                 End If

@@ -94,7 +94,7 @@ Namespace ActivityLogReports
     Public Class SourceSelectionDialog
         Inherits ActivityLogExport.MetadataColumnPicker
 
-        Public ReadOnly Property FBTW2Z() As Dictionary(Of String, String)
+        Public ReadOnly Property CheckedMetadataColumns() As Dictionary(Of String, String)
             Get
                 Return CheckedLibraries
             End Get
