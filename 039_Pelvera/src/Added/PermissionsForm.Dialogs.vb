@@ -104,7 +104,7 @@ Namespace ActivityLogReports
     Public Class ColumnOptionDialog
         Inherits ActivityLogExport.TermCreationDialog
 
-        Public ReadOnly Property Aj9FuZ() As String
+        Public ReadOnly Property SourceList() As String
             Get
                 Return EmptyString
             End Get
