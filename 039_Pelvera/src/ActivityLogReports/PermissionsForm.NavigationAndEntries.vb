@@ -479,17 +479,17 @@ Partial Public Class PermissionsForm
             ' Each column type uses a different ColumnOptions constructor with different dialog
             ' fields.
             If frmColumnOption.hst = ReportStrings.eyl() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.hss, frmColumnOption.hst, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.hsu))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.hst, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.hsu))
             ElseIf frmColumnOption.hst = ReportStrings.eyd() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.hss, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsv))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsv))
             Else
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.hss, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsx, False))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsx, False))
             End If
 
             If row Is Nothing Then
                 row = m_dtCreateAttributes.NewRow()
                 row(ReportStrings.dfc()) = frmColumnOption.SourceList
-                row(ReportStrings.dfe()) = frmColumnOption.hss
+                row(ReportStrings.dfe()) = frmColumnOption.SourceColumn
                 row(ReportStrings.dfg()) = frmColumnOption.hst
                 If frmColumnOption.hst = ReportStrings.eyd() Then
                     ' The summary column joins the type-specific values with ReportStrings.hcc().

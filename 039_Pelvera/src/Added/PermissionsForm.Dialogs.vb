@@ -110,7 +110,7 @@ Namespace ActivityLogReports
             End Get
         End Property
 
-        Public ReadOnly Property hss() As String
+        Public ReadOnly Property SourceColumn() As String
             Get
                 Return SourceColumnName
             End Get
