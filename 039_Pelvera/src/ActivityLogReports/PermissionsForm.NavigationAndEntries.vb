@@ -478,25 +478,25 @@ Partial Public Class PermissionsForm
             columnOptionsMapping = ColumnCreationOptionsmanager.__n7c6805c69d6f2747d1d935f8(SelectedNodeText)
             ' Each column type uses a different ColumnOptions constructor with different dialog
             ' fields.
-            If frmColumnOption.hst = ReportStrings.eyl() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.hst, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.hsu))
-            ElseIf frmColumnOption.hst = ReportStrings.eyd() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsv))
+            If frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.hsu))
+            ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyd() Then
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.hsu, frmColumnOption.hsv))
             Else
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.hst, frmColumnOption.hsu, frmColumnOption.hsx, False))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.hsu, frmColumnOption.hsx, False))
             End If
 
             If row Is Nothing Then
                 row = m_dtCreateAttributes.NewRow()
                 row(ReportStrings.dfc()) = frmColumnOption.SourceList
                 row(ReportStrings.dfe()) = frmColumnOption.SourceColumn
-                row(ReportStrings.dfg()) = frmColumnOption.hst
-                If frmColumnOption.hst = ReportStrings.eyd() Then
+                row(ReportStrings.dfg()) = frmColumnOption.SourceColumnType
+                If frmColumnOption.SourceColumnType = ReportStrings.eyd() Then
                     ' The summary column joins the type-specific values with ReportStrings.hcc().
                     ' Two values are joined for the type eyd() and for other types, and three for
                     ' the type eyl().
                     row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsv, ReportStrings.hcc(), frmColumnOption.hsu)
-                ElseIf frmColumnOption.hst = ReportStrings.eyl() Then
+                ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
                     row(ReportStrings.dfi()) = String.Concat(frmColumnOption.tR6XcZ, ReportStrings.hcc(), frmColumnOption.hsw, ReportStrings.hcc(), frmColumnOption.hsu)
                 Else
                     row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsx, ReportStrings.hcc(), frmColumnOption.hsu)

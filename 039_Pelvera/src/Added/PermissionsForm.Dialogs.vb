@@ -116,7 +116,7 @@ Namespace ActivityLogReports
             End Get
         End Property
 
-        Public ReadOnly Property hst() As String
+        Public ReadOnly Property SourceColumnType() As String
             Get
                 Return ContentType
             End Get
