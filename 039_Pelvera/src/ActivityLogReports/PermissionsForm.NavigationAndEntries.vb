@@ -479,11 +479,11 @@ Partial Public Class PermissionsForm
             ' Each column type uses a different ColumnOptions constructor with different dialog
             ' fields.
             If frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.hsu))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.TargetValue))
             ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyd() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.hsu, frmColumnOption.hsv))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.hsv))
             Else
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.hsu, frmColumnOption.hsx, False))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.hsx, False))
             End If
 
             If row Is Nothing Then
@@ -495,11 +495,11 @@ Partial Public Class PermissionsForm
                     ' The summary column joins the type-specific values with ReportStrings.hcc().
                     ' Two values are joined for the type eyd() and for other types, and three for
                     ' the type eyl().
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsv, ReportStrings.hcc(), frmColumnOption.hsu)
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsv, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.tR6XcZ, ReportStrings.hcc(), frmColumnOption.hsw, ReportStrings.hcc(), frmColumnOption.hsu)
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.tR6XcZ, ReportStrings.hcc(), frmColumnOption.hsw, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 Else
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsx, ReportStrings.hcc(), frmColumnOption.hsu)
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsx, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 End If
                 m_dtCreateAttributes.Rows.Add(row)
                 m_dtCreateAttributes.AcceptChanges()

@@ -122,7 +122,7 @@ Namespace ActivityLogReports
             End Get
         End Property
 
-        Public ReadOnly Property hsu() As String
+        Public ReadOnly Property TargetValue() As String
             Get
                 Return ShowFieldName
             End Get
