@@ -481,7 +481,7 @@ Partial Public Class PermissionsForm
             If frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
                 columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.tR6XcZ, frmColumnOption.hsw, frmColumnOption.TargetValue))
             ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyd() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.hsv))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.LookupList))
             Else
                 columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.hsx, False))
             End If
@@ -495,7 +495,7 @@ Partial Public Class PermissionsForm
                     ' The summary column joins the type-specific values with ReportStrings.hcc().
                     ' Two values are joined for the type eyd() and for other types, and three for
                     ' the type eyl().
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsv, ReportStrings.hcc(), frmColumnOption.TargetValue)
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.LookupList, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
                     row(ReportStrings.dfi()) = String.Concat(frmColumnOption.tR6XcZ, ReportStrings.hcc(), frmColumnOption.hsw, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 Else

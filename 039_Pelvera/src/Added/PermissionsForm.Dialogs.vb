@@ -128,7 +128,7 @@ Namespace ActivityLogReports
             End Get
         End Property
 
-        Public ReadOnly Property hsv() As String
+        Public ReadOnly Property LookupList() As String
             Get
                 Return TargetListName
             End Get
