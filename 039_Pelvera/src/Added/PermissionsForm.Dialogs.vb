@@ -134,7 +134,7 @@ Namespace ActivityLogReports
             End Get
         End Property
 
-        Public ReadOnly Property tR6XcZ() As String
+        Public ReadOnly Property TermStore() As String
             Get
                 Return TermStoreName
             End Get
