@@ -479,7 +479,7 @@ Partial Public Class PermissionsForm
             ' Each column type uses a different ColumnOptions constructor with different dialog
             ' fields.
             If frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
-                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TermStore, frmColumnOption.hsw, frmColumnOption.TargetValue))
+                columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TermStore, frmColumnOption.TermGroup, frmColumnOption.TargetValue))
             ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyd() Then
                 columnOptionsMapping.columnOption.columns.Add(New ColumnOptions(frmColumnOption.SourceList, frmColumnOption.SourceColumn, frmColumnOption.SourceColumnType, frmColumnOption.TargetValue, frmColumnOption.LookupList))
             Else
@@ -497,7 +497,7 @@ Partial Public Class PermissionsForm
                     ' the type eyl().
                     row(ReportStrings.dfi()) = String.Concat(frmColumnOption.LookupList, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 ElseIf frmColumnOption.SourceColumnType = ReportStrings.eyl() Then
-                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.TermStore, ReportStrings.hcc(), frmColumnOption.hsw, ReportStrings.hcc(), frmColumnOption.TargetValue)
+                    row(ReportStrings.dfi()) = String.Concat(frmColumnOption.TermStore, ReportStrings.hcc(), frmColumnOption.TermGroup, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 Else
                     row(ReportStrings.dfi()) = String.Concat(frmColumnOption.hsx, ReportStrings.hcc(), frmColumnOption.TargetValue)
                 End If

@@ -140,7 +140,7 @@ Namespace ActivityLogReports
             End Get
         End Property
 
-        Public ReadOnly Property hsw() As String
+        Public ReadOnly Property TermGroup() As String
             Get
                 Return GroupName
             End Get
