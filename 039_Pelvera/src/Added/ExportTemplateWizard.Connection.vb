@@ -263,7 +263,7 @@ Namespace ActivityLogReports
             MyBase.New(settings, listTask, folderTask, itemTask, False)
         End Sub
 
-        Public WriteOnly Property ghR9EZ() As String
+        Public WriteOnly Property EditorTitle() As String
             Set(ByVal value As String)
                 FormTitle = value
             End Set

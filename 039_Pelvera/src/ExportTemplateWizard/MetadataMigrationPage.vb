@@ -431,7 +431,7 @@ Public Partial Class MetadataMigrationPage
             ' The editor works directly on _TaskSettings; the three flags pick the rule kind, True
             ' in the first place for lists, the second for folders and the third for items.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, True, False, False)
-            ruleEditor.ghR9EZ = ReportStrings.fqk
+            ruleEditor.EditorTitle = ReportStrings.fqk
             ruleEditor.vuLWdZ = ReportStrings.fql
             ruleEditor.hxx = ReportStrings.fqb
             ' Only OK refreshes the box; on any other result the box keeps its current items.
@@ -468,7 +468,7 @@ Public Partial Class MetadataMigrationPage
         Try
             ' Folder rules: the second flag is True.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, True, False)
-            ruleEditor.ghR9EZ = ReportStrings.fqg
+            ruleEditor.EditorTitle = ReportStrings.fqg
             ruleEditor.vuLWdZ = ReportStrings.fqh
             ruleEditor.hxx = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
@@ -500,7 +500,7 @@ Public Partial Class MetadataMigrationPage
         Try
             ' Item rules: the third flag is True.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, False, True)
-            ruleEditor.ghR9EZ = ReportStrings.fpz
+            ruleEditor.EditorTitle = ReportStrings.fpz
             ruleEditor.vuLWdZ = ReportStrings.fqa
             ruleEditor.hxx = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
