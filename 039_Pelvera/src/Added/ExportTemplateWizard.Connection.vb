@@ -269,7 +269,7 @@ Namespace ActivityLogReports
             End Set
         End Property
 
-        Public WriteOnly Property vuLWdZ() As String
+        Public WriteOnly Property EditorBanner() As String
             Set(ByVal value As String)
                 BannerText = value
             End Set

@@ -432,7 +432,7 @@ Public Partial Class MetadataMigrationPage
             ' in the first place for lists, the second for folders and the third for items.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, True, False, False)
             ruleEditor.EditorTitle = ReportStrings.fqk
-            ruleEditor.vuLWdZ = ReportStrings.fql
+            ruleEditor.EditorBanner = ReportStrings.fql
             ruleEditor.hxx = ReportStrings.fqb
             ' Only OK refreshes the box; on any other result the box keeps its current items.
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
@@ -469,7 +469,7 @@ Public Partial Class MetadataMigrationPage
             ' Folder rules: the second flag is True.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, True, False)
             ruleEditor.EditorTitle = ReportStrings.fqg
-            ruleEditor.vuLWdZ = ReportStrings.fqh
+            ruleEditor.EditorBanner = ReportStrings.fqh
             ruleEditor.hxx = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.FolderRulesBox.Items.Clear()
@@ -501,7 +501,7 @@ Public Partial Class MetadataMigrationPage
             ' Item rules: the third flag is True.
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, False, True)
             ruleEditor.EditorTitle = ReportStrings.fpz
-            ruleEditor.vuLWdZ = ReportStrings.fqa
+            ruleEditor.EditorBanner = ReportStrings.fqa
             ruleEditor.hxx = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.ItemRulesBox.Items.Clear()
