@@ -275,7 +275,7 @@ Namespace ActivityLogReports
             End Set
         End Property
 
-        Public WriteOnly Property hxx() As String
+        Public WriteOnly Property ImportCaption() As String
             Set(ByVal value As String)
                 ImportLabelText = value
             End Set

@@ -433,7 +433,7 @@ Public Partial Class MetadataMigrationPage
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, True, False, False)
             ruleEditor.EditorTitle = ReportStrings.fqk
             ruleEditor.EditorBanner = ReportStrings.fql
-            ruleEditor.hxx = ReportStrings.fqb
+            ruleEditor.ImportCaption = ReportStrings.fqb
             ' Only OK refreshes the box; on any other result the box keeps its current items.
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 ' The box is rebuilt from TaskSettings, not from the dialog, so it shows only what
@@ -470,7 +470,7 @@ Public Partial Class MetadataMigrationPage
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, True, False)
             ruleEditor.EditorTitle = ReportStrings.fqg
             ruleEditor.EditorBanner = ReportStrings.fqh
-            ruleEditor.hxx = ReportStrings.fqb
+            ruleEditor.ImportCaption = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.FolderRulesBox.Items.Clear()
                 For Each rule As Pelvera.XPlica.Exporting.Model.MigrationRules In Me._TaskSettings.FolderMetadataRules
@@ -502,7 +502,7 @@ Public Partial Class MetadataMigrationPage
             ruleEditor = New ActivityLogReports.RuleEditorDialog(Me._TaskSettings, False, False, True)
             ruleEditor.EditorTitle = ReportStrings.fpz
             ruleEditor.EditorBanner = ReportStrings.fqa
-            ruleEditor.hxx = ReportStrings.fqb
+            ruleEditor.ImportCaption = ReportStrings.fqb
             If ruleEditor.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.ItemRulesBox.Items.Clear()
                 For Each rule As Pelvera.XPlica.Exporting.Model.MigrationRules In Me._TaskSettings.ItemMetadataRules
