@@ -20,9 +20,9 @@ Public Class TaskFolderService
       Dim isCopied As Boolean = False
       ldr = Nothing
       Try
-         ' Nothing is read or written unless RQ2tB accepts the source name. The function then
+         ' Nothing is read or written unless TaskExists accepts the source name. The function then
          ' returns False.
-         If (AccountSettingsStore.RQ2tB(sourceTaskName)) Then
+         If (AccountSettingsStore.TaskExists(sourceTaskName)) Then
             Dim profileStorePath As String
             Dim taskFilePath As String
             Dim ldefaultLookupTemplate As String

@@ -50,7 +50,7 @@ Namespace AppHost
         End Function
 
         ''' <summary>True when a task of this name is saved.</summary>
-        Public Shared Function RQ2tB(ByVal taskName As String) As Boolean
+        Public Shared Function TaskExists(ByVal taskName As String) As Boolean
             Return TaskManagerBase.IsTaskExists(taskName)
         End Function
 

@@ -140,7 +140,7 @@ Namespace ExportWizard
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Me.TaskNameTextBox.Select()
                     Return False
-                ElseIf AppHost.AccountSettingsStore.RQ2tB(Me.TaskNameTextBox.Text.Trim) Then
+                ElseIf AppHost.AccountSettingsStore.TaskExists(Me.TaskNameTextBox.Text.Trim) Then
                     MessageBox.Show(String.Concat(Strings2.fte(), Me.TaskNameTextBox.Text.Trim, Strings2.ftf()), msgCaption, _
                             MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Me.TaskNameTextBox.Select()
