@@ -152,7 +152,7 @@ Namespace ReferenceSelection
         Private ppyWz As IRemoteSessionSource
         Private referenceTemplates As TemplateCatalog
         Private currentList As ListDataResult
-        Private SWwCbZ As RemoteListResultWithFields
+        Private currentListResult As RemoteListResultWithFields
 
         ''' <summary>Go loads the fields of a well-formed web address only (the list's own check follows in the load).</summary>
         Private Function IsUrlWellFormed() As Boolean

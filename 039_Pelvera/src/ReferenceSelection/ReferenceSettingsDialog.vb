@@ -31,7 +31,7 @@ Partial Public Class ReferenceSettingsDialog
 
 #Region "Constructor"
     Public Sub New(ByVal taskSettings As TaskSettings)
-        Me.SWwCbZ = Nothing
+        Me.currentListResult = Nothing
 
         ' This call is required by the designer.
         InitializeComponent()
@@ -472,8 +472,8 @@ Partial Public Class ReferenceSettingsDialog
                 Case RemoteObjectType.List
                     Me.currentList = CType(response, ListDataResult)
                 Case RemoteObjectType.Form
-                    Me.SWwCbZ = CType(response, RemoteListResultWithFields)
-                    Me.currentList = Me.SWwCbZ.GetList()
+                    Me.currentListResult = CType(response, RemoteListResultWithFields)
+                    Me.currentList = Me.currentListResult.GetList()
                 Case Else
                     Me.currentList = Nothing
                     MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
