@@ -5,7 +5,7 @@ Namespace WizardViews
 
 Partial Public Class ExportViewBase
 
-    Protected Property ppyWz() As SiteConnection
+    Protected Property SourceSiteConnection() As SiteConnection
         Get
             Return SourceLocation
         End Get

@@ -43,10 +43,10 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Property SourceWeb As SiteConnection
             Get
-                Return ppyWz
+                Return SourceSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                ppyWz = value
+                SourceSiteConnection = value
             End Set
         End Property
 
@@ -64,7 +64,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
             Get
-                Return ppyWz.RequestManager.GetCredentials()
+                Return SourceSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -375,10 +375,10 @@ Namespace App.ExportTasks
         ''' </summary>
         Public Property SourceWeb As SiteConnection
             Get
-                Return ppyWz
+                Return SourceSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                ppyWz = value
+                SourceSiteConnection = value
             End Set
         End Property
 
@@ -396,7 +396,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
             Get
-                Return ppyWz.RequestManager.GetCredentials()
+                Return SourceSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
