@@ -14,7 +14,7 @@ Partial Public Class ExportViewBase
         End Set
     End Property
 
-    Protected Property bzy() As SiteConnection
+    Protected Property DestinationSiteConnection() As SiteConnection
         Get
             Return DestinationLocation
         End Get

@@ -52,10 +52,10 @@ Namespace App.ExportTasks
 
         Public Property DestinationWeb As SiteConnection
             Get
-                Return bzy
+                Return DestinationSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                bzy = value
+                DestinationSiteConnection = value
             End Set
         End Property
 
@@ -73,7 +73,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
             Get
-                Return bzy.RequestManager.GetCredentials()
+                Return DestinationSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
