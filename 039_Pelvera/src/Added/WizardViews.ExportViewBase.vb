@@ -78,7 +78,7 @@ Public MustInherit Class ExportViewBase
         End Get
     End Property
 
-    Protected ReadOnly Property ISOx2() As Pelvera.Windows.Application.UI.IView
+    Protected ReadOnly Property DisplayedView() As Pelvera.Windows.Application.UI.IView
         Get
             Return GetActiveView()
         End Get

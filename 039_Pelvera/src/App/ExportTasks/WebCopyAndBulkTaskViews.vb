@@ -222,7 +222,7 @@ Namespace App.ExportTasks
 
                 If Me.IsDirty Then
 
-                    Select Case ISOx2.ViewName
+                    Select Case DisplayedView.ViewName
 
                         ' A change on this page disables the later pages built from the settings
                         ' it edits.
@@ -559,7 +559,7 @@ Namespace App.ExportTasks
 
                 If Me.IsDirty Then
 
-                    Select Case ISOx2.ViewName
+                    Select Case DisplayedView.ViewName
 
                         Case Strings2.hbk()
 
