@@ -49,7 +49,7 @@ Namespace AppHost
     Partial Public NotInheritable Class GridHelper
 
         ''' <summary>Stops the grid's painting while it is filled (MetadataForm: SuspendDrawing).</summary>
-        Public Shared Sub Sz1ySZ(ByVal grid As System.Windows.Forms.DataGridView)
+        Public Shared Sub SuspendGridPainting(ByVal grid As System.Windows.Forms.DataGridView)
             BeginGridUpdate(grid)
         End Sub
 

@@ -202,7 +202,7 @@ Partial Public Class MetadataBrowserForm
             processStatusUpdater.SetMarqueeStyle(True)
 
             'Disable datagrid
-            AppHost.GridHelper.Sz1ySZ(MetadataDataGridView)
+            AppHost.GridHelper.SuspendGridPainting(MetadataDataGridView)
 
             If HasTotalRowCount Then
                 processStatusUpdater.__na8681e1addc28b345904a4d2(ExportWizard.Strings2.feq(), 0)
