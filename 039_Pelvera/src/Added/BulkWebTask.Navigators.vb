@@ -23,7 +23,7 @@ Partial Public Class ExportViewBase
         End Set
     End Property
 
-    Protected Property cae() As SiteConnection
+    Protected Property TargetSiteConnection() As SiteConnection
         Get
             Return DestinationLocation
         End Get

@@ -384,10 +384,10 @@ Namespace App.ExportTasks
 
         Public Property DestinationWeb As SiteConnection
             Get
-                Return cae
+                Return TargetSiteConnection
             End Get
             Set(ByVal value As SiteConnection)
-                cae = value
+                TargetSiteConnection = value
             End Set
         End Property
 
@@ -405,7 +405,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
             Get
-                Return cae.RequestManager.GetCredentials()
+                Return TargetSiteConnection.RequestManager.GetCredentials()
             End Get
         End Property
 
