@@ -195,35 +195,35 @@ Partial Public Class MappingSettingsForm
     End Sub
 
     Private Sub AddColumnOption(e As Object, h As EventArgs)
-        Dim cvus As New TermCreationDialog()
+        Dim optionDialog As New TermCreationDialog()
         Dim cor As DataRow
 
-        If cvus.ShowDialog(Me) = DialogResult.OK Then
+        If optionDialog.ShowDialog(Me) = DialogResult.OK Then
             columnOptionsManager = ColumnCreationOptionsmanager.[New](SelectedNodeText)
             ' ContentType picks which ColumnOptions constructor is used. Each branch passes a
             ' different set of dialog values.
-            If cvus.ContentType = ExportWizard.Strings2.fil() Then
-                columnOptionsManager.columnOption.columns.Add(New ColumnOptions(cvus.EmptyString, cvus.SourceColumnName, cvus.ContentType, cvus.TermStoreName, cvus.GroupName, cvus.ShowFieldName))
-            ElseIf cvus.ContentType = ExportWizard.Strings2.fic() Then
-                columnOptionsManager.columnOption.columns.Add(New ColumnOptions(cvus.EmptyString, cvus.SourceColumnName, cvus.ContentType, cvus.ShowFieldName, cvus.TargetListName))
+            If optionDialog.ContentType = ExportWizard.Strings2.fil() Then
+                columnOptionsManager.columnOption.columns.Add(New ColumnOptions(optionDialog.EmptyString, optionDialog.SourceColumnName, optionDialog.ContentType, optionDialog.TermStoreName, optionDialog.GroupName, optionDialog.ShowFieldName))
+            ElseIf optionDialog.ContentType = ExportWizard.Strings2.fic() Then
+                columnOptionsManager.columnOption.columns.Add(New ColumnOptions(optionDialog.EmptyString, optionDialog.SourceColumnName, optionDialog.ContentType, optionDialog.ShowFieldName, optionDialog.TargetListName))
             Else
-                columnOptionsManager.columnOption.columns.Add(New ColumnOptions(cvus.EmptyString, cvus.SourceColumnName, cvus.ContentType, cvus.ShowFieldName, cvus.LookupListName, False))
+                columnOptionsManager.columnOption.columns.Add(New ColumnOptions(optionDialog.EmptyString, optionDialog.SourceColumnName, optionDialog.ContentType, optionDialog.ShowFieldName, optionDialog.LookupListName, False))
             End If
             ' cor is declared just above and not assigned, so a new row is added for every
             ' confirmed dialog.
             If cor Is Nothing Then
                 cor = columnOptionsTable.NewRow()
-                cor(ExportWizard.Strings2.dmk()) = cvus.EmptyString
-                cor(ExportWizard.Strings2.dmm()) = cvus.SourceColumnName
-                cor(ExportWizard.Strings2.dmo()) = cvus.ContentType
-                If cvus.ContentType = ExportWizard.Strings2.fic() Then
+                cor(ExportWizard.Strings2.dmk()) = optionDialog.EmptyString
+                cor(ExportWizard.Strings2.dmm()) = optionDialog.SourceColumnName
+                cor(ExportWizard.Strings2.dmo()) = optionDialog.ContentType
+                If optionDialog.ContentType = ExportWizard.Strings2.fic() Then
                     ' The detail cell joins its parts with the same separator. Term store, group
                     ' and field give three parts, while the other two kinds give two.
-                    cor(ExportWizard.Strings2.dmq()) = cvus.TargetListName & ExportWizard.Strings2.hql() & cvus.ShowFieldName
-                ElseIf cvus.ContentType = ExportWizard.Strings2.fil() Then
-                    cor(ExportWizard.Strings2.dmq()) = cvus.TermStoreName & ExportWizard.Strings2.hql() & cvus.GroupName & ExportWizard.Strings2.hql() & cvus.ShowFieldName
+                    cor(ExportWizard.Strings2.dmq()) = optionDialog.TargetListName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
+                ElseIf optionDialog.ContentType = ExportWizard.Strings2.fil() Then
+                    cor(ExportWizard.Strings2.dmq()) = optionDialog.TermStoreName & ExportWizard.Strings2.hql() & optionDialog.GroupName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
                 Else
-                    cor(ExportWizard.Strings2.dmq()) = cvus.LookupListName & ExportWizard.Strings2.hql() & cvus.ShowFieldName
+                    cor(ExportWizard.Strings2.dmq()) = optionDialog.LookupListName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
                 End If
                 columnOptionsTable.Rows.Add(cor)
                 columnOptionsTable.AcceptChanges()
