@@ -196,7 +196,7 @@ Partial Public Class MappingSettingsForm
 
     Private Sub AddColumnOption(e As Object, h As EventArgs)
         Dim optionDialog As New TermCreationDialog()
-        Dim cor As DataRow
+        Dim optionRow As DataRow
 
         If optionDialog.ShowDialog(Me) = DialogResult.OK Then
             columnOptionsManager = ColumnCreationOptionsmanager.[New](SelectedNodeText)
@@ -209,23 +209,23 @@ Partial Public Class MappingSettingsForm
             Else
                 columnOptionsManager.columnOption.columns.Add(New ColumnOptions(optionDialog.EmptyString, optionDialog.SourceColumnName, optionDialog.ContentType, optionDialog.ShowFieldName, optionDialog.LookupListName, False))
             End If
-            ' cor is declared just above and not assigned, so a new row is added for every
+            ' optionRow is declared just above and not assigned, so a new row is added for every
             ' confirmed dialog.
-            If cor Is Nothing Then
-                cor = columnOptionsTable.NewRow()
-                cor(ExportWizard.Strings2.dmk()) = optionDialog.EmptyString
-                cor(ExportWizard.Strings2.dmm()) = optionDialog.SourceColumnName
-                cor(ExportWizard.Strings2.dmo()) = optionDialog.ContentType
+            If optionRow Is Nothing Then
+                optionRow = columnOptionsTable.NewRow()
+                optionRow(ExportWizard.Strings2.dmk()) = optionDialog.EmptyString
+                optionRow(ExportWizard.Strings2.dmm()) = optionDialog.SourceColumnName
+                optionRow(ExportWizard.Strings2.dmo()) = optionDialog.ContentType
                 If optionDialog.ContentType = ExportWizard.Strings2.fic() Then
                     ' The detail cell joins its parts with the same separator. Term store, group
                     ' and field give three parts, while the other two kinds give two.
-                    cor(ExportWizard.Strings2.dmq()) = optionDialog.TargetListName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
+                    optionRow(ExportWizard.Strings2.dmq()) = optionDialog.TargetListName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
                 ElseIf optionDialog.ContentType = ExportWizard.Strings2.fil() Then
-                    cor(ExportWizard.Strings2.dmq()) = optionDialog.TermStoreName & ExportWizard.Strings2.hql() & optionDialog.GroupName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
+                    optionRow(ExportWizard.Strings2.dmq()) = optionDialog.TermStoreName & ExportWizard.Strings2.hql() & optionDialog.GroupName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
                 Else
-                    cor(ExportWizard.Strings2.dmq()) = optionDialog.LookupListName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
+                    optionRow(ExportWizard.Strings2.dmq()) = optionDialog.LookupListName & ExportWizard.Strings2.hql() & optionDialog.ShowFieldName
                 End If
-                columnOptionsTable.Rows.Add(cor)
+                columnOptionsTable.Rows.Add(optionRow)
                 columnOptionsTable.AcceptChanges()
                 columnOptionsChanged = True
                 settingsChanged = True
