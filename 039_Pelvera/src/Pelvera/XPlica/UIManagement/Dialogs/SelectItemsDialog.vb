@@ -1030,15 +1030,15 @@ Public Class SelectItemsDialog
                 Dim selectedNode As String = CType(e.ProcessStartInfo, String)
                 Dim TempselectedNode As String = String.Empty
                 Dim _webTemplateType As SPWebBrowser = _sourceWeb.RequestManager.GetNodeInfo(selectedNode, TempselectedNode, Nothing)
-                Dim DM652010_1 As String
+                Dim hostName As String
                 Dim Web2 As SPMetadataRemoteUpdater
                 Dim SOMout2 As String
                 Dim SOM_webtemplate2 As String
                 Try
                     If Not _webTemplateType Is Nothing Then
                         If _webTemplateType.WebVersion.Family <= SPVersionFamily.webservicesMOSS2010 Then
-                            DM652010_1 = ""
-                            If SPFeatureVerifier.VerifyXPlicaServicesExistence(_webTemplateType.ConnectedSiteUrl, _webTemplateType.LibraryUrl, _sourceWeb.RequestManager, _webTemplateType.WebVersion, DM652010_1) Then
+                            hostName = ""
+                            If SPFeatureVerifier.VerifyXPlicaServicesExistence(_webTemplateType.ConnectedSiteUrl, _webTemplateType.LibraryUrl, _sourceWeb.RequestManager, _webTemplateType.WebVersion, hostName) Then
 
                                 Web2 = New SPMetadataRemoteUpdater(_webTemplateType.ConnectedSiteUrl, _webTemplateType.LibraryUrl, _webTemplateType.RequestManager, _webTemplateType.WebVersion)
                                 If Not Web2 Is Nothing Then
