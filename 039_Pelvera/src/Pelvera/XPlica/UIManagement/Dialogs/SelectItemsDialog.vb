@@ -812,16 +812,16 @@ Public Class SelectItemsDialog
                                     Catch ex As Exception
 
                                     End Try
-                                    Dim staus123 As Boolean = False
+                                    Dim itemAdded As Boolean = False
 
                                     ' For MOSS2007 sources the site template argument is empty;
                                     ' all others pass the Classic resource value.
                                     If _sourceWeb.WebVersion.Family = SPVersionFamily.webservicesMOSS2007 Then
-                                        staus123 = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, "", Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
+                                        itemAdded = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, "", Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
                                     Else
-                                        staus123 = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, ResourceUtils.GetString("Classic", True), Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
+                                        itemAdded = Me.Invoke(New AddItem(AddressOf _taskSettings.ExportItems.Add), selectedNode.Url, strDestinationPath, selectedNode.Text, _sourceListUrl, ResourceUtils.GetString("blank_subsite", True), Chr(34) & Chr(34), curNodeItemType, False, False, True, ResourceUtils.GetString("Classic", True), Convert.ToInt16(selectedDestinationNode.BaseType), traversal, False, InventorytextVal, "", "", "", False, False, strTraversal, selectedNode.WebTemplate, selectedDestinationNode.WebTemplate)
                                     End If
-                                    If Not staus123 Then
+                                    If Not itemAdded Then
                                         arrValue.AppendLine(selectedNode.Url)
 
                                     Else
