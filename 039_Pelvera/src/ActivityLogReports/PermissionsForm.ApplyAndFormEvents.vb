@@ -22,7 +22,7 @@ Partial Public Class PermissionsForm
                         ' With an empty grid and allowEmptyMapping False, the user is warned, the
                         ' node is reselected and nothing is written.
                         If (domainMappingGrid.Rows.Count = 0 AndAlso allowEmptyMapping = False) Then
-                            Dim __res8888 As DialogResult = MessageBox.Show(String.Concat(ReportStrings.NoDomainsMessageStart(), nodeName, ReportStrings.NoEntriesMessageEnd()), ReportStrings.ErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            Dim answer As DialogResult = MessageBox.Show(String.Concat(ReportStrings.NoDomainsMessageStart(), nodeName, ReportStrings.NoEntriesMessageEnd()), ReportStrings.ErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             treeView.SelectedNode = treeView.Nodes(listNodeIndex).Nodes.Find(nodeName, False)(0)
                             Return
                         End If
@@ -42,7 +42,7 @@ Partial Public Class PermissionsForm
                         activeMapping.SaveSettings(False, True, False)
                     Case documentNodeIndex
                         If (mappingGrid.Rows.Count = 0 AndAlso allowEmptyMapping = False) Then
-                            Dim __res8888 As DialogResult = MessageBox.Show(String.Concat(ReportStrings.NoUsersMessageStart(), nodeName, ReportStrings.NoEntriesMessageEnd()), ReportStrings.UserMappingErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            Dim answer As DialogResult = MessageBox.Show(String.Concat(ReportStrings.NoUsersMessageStart(), nodeName, ReportStrings.NoEntriesMessageEnd()), ReportStrings.UserMappingErrorCaption(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             treeView.SelectedNode = treeView.Nodes(documentNodeIndex).Nodes.Find(nodeName, False)(0)
                             Return
                         End If
