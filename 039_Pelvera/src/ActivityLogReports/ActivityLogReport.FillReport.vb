@@ -15,7 +15,7 @@ Partial Public Class ActivityLogReport
         Dim oCountCmd As System.Data.OleDb.OleDbCommand
         Dim connString As System.Text.StringBuilder
         Dim dLevel, dGroup As Double
-        Dim Li As Long = 0
+        Dim rowIndex As Long = 0
         Dim Le As Long = 0
         Dim buff As Boolean = False
         Dim dbPath As String = ExportTemplateWizard.ReportStrings.AuditDbPath()
@@ -59,7 +59,7 @@ Partial Public Class ActivityLogReport
             End If
         End Try
 
-        Li = 0
+        rowIndex = 0
         ' Le holds the total count here. Inside the page loop it is reused as the row limit of the
         ' current page.
         Le = nTotCount
@@ -78,12 +78,12 @@ Partial Public Class ActivityLogReport
 
 
                         e.OnBeginPage()
-                        ' Li counts rows within the current page, not across the whole report. For
+                        ' rowIndex counts rows within the current page, not across the whole report. For
                         ' example, with a page size of 50, the 25th row of any page reports
                         ' CInt(25 / 50 * 100) = 50 percent.
-                        Li = 0
+                        rowIndex = 0
                         Le = e.PageRowCount
-                        While Li < Le AndAlso oReader.Read()
+                        While rowIndex < Le AndAlso oReader.Read()
                             ' The values are reset for every row so that a null column cannot keep
                             ' the previous row's number. TryParse also leaves 0 when the text is
                             ' not a number.
@@ -111,8 +111,8 @@ Partial Public Class ActivityLogReport
                                                     IIf(oReader.Item(ExportTemplateWizard.ReportStrings.UuidColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.UuidColumn()))
                                                 }, False, False, False, "")
 
-                            Li += 1
-                            ReportHost.ProcessPercentage(e.ProcessText, CInt(Li / Le * 100))
+                            rowIndex += 1
+                            ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / Le * 100))
                             If ReportHost.DisplayCancel Then Exit While
                         End While
                     Catch ex As Exception
@@ -169,7 +169,7 @@ Partial Public Class ActivityLogReport
         Dim oCountCmd As System.Data.OleDb.OleDbCommand
         Dim connString As System.Text.StringBuilder
         Dim sSQL As String
-        Dim Li As Long = 0
+        Dim rowIndex As Long = 0
         Dim Le As Long = 0
         Dim buff As Boolean = False
         Dim dbPath As String = ExportTemplateWizard.ReportStrings.GroupedAuditDbPath()
@@ -211,7 +211,7 @@ Partial Public Class ActivityLogReport
         End Try
 
 
-        Li = 0
+        rowIndex = 0
         Le = nTotCount
         Try
             e.TotalRowCount = nTotCount
@@ -228,13 +228,13 @@ Partial Public Class ActivityLogReport
 
 
                             e.OnBeginPage()
-                            Li = 0
+                            rowIndex = 0
                             Le = e.PageRowCount
                             Dim Increment As Integer = 0
 
                             ' Null Source and Target columns get default texts. All other null
                             ' columns become empty strings.
-                            While Li < Le AndAlso oReader.Read()
+                            While rowIndex < Le AndAlso oReader.Read()
                                 e.AddRow(New Object() {
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn())),
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn())),
@@ -245,9 +245,9 @@ Partial Public Class ActivityLogReport
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.DetailIdColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.DetailIdColumn())),
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.DetailDescColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.DetailDescColumn()))},
                                            False, False, Increment = -5, "")
-                                Li += 1
+                                rowIndex += 1
 
-                                ReportHost.ProcessPercentage(e.ProcessText, CInt(Li / Le * 100))
+                                ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / Le * 100))
                                 If ReportHost.DisplayCancel Then Exit While
                             End While
 
@@ -265,10 +265,10 @@ Partial Public Class ActivityLogReport
                         If ReportHost.DisplayCancel Then Exit While
                     End While
                 Else
-                    ' Li and Le still hold 0 and the total count from above. This single pass
+                    ' rowIndex and Le still hold 0 and the total count from above. This single pass
                     ' therefore reads at most the number of rows the count query returned, and the
                     ' percentage runs over the whole report.
-                    While Li < Le AndAlso oReader.Read()
+                    While rowIndex < Le AndAlso oReader.Read()
                         e.AddRow(New Object() {
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn())),
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn())),
@@ -279,9 +279,9 @@ Partial Public Class ActivityLogReport
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.DetailIdColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.DetailIdColumn())),
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.DetailDescColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.DetailDescColumn()))},
                                            False, False, False, "")
-                        Li += 1
+                        rowIndex += 1
 
-                        ReportHost.ProcessPercentage(e.ProcessText, CInt(Li / Le * 100))
+                        ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / Le * 100))
                         If ReportHost.DisplayCancel Then Exit While
                     End While
                 End If
