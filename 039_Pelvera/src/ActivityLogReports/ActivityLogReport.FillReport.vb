@@ -16,7 +16,7 @@ Partial Public Class ActivityLogReport
         Dim connString As System.Text.StringBuilder
         Dim dLevel, dGroup As Double
         Dim rowIndex As Long = 0
-        Dim Le As Long = 0
+        Dim rowLimit As Long = 0
         Dim buff As Boolean = False
         Dim dbPath As String = ExportTemplateWizard.ReportStrings.AuditDbPath()
         Try
@@ -60,9 +60,9 @@ Partial Public Class ActivityLogReport
         End Try
 
         rowIndex = 0
-        ' Le holds the total count here. Inside the page loop it is reused as the row limit of the
+        ' rowLimit holds the total count here. Inside the page loop it is reused as the row limit of the
         ' current page.
-        Le = nTotCount
+        rowLimit = nTotCount
         Try
             ' The total is set before OnPrepare even when opening failed and it is still 0.
             e.TotalRowCount = nTotCount
@@ -72,7 +72,7 @@ Partial Public Class ActivityLogReport
 
             ' All three conditions must hold. A zero count shows the no-records row even if the
             ' reader is open.
-            If buff And Le > 0 And Not oReader Is Nothing Then
+            If buff And rowLimit > 0 And Not oReader Is Nothing Then
                 While e.TotalRowCount > 0 And buff
                     Try
 
@@ -82,8 +82,8 @@ Partial Public Class ActivityLogReport
                         ' example, with a page size of 50, the 25th row of any page reports
                         ' CInt(25 / 50 * 100) = 50 percent.
                         rowIndex = 0
-                        Le = e.PageRowCount
-                        While rowIndex < Le AndAlso oReader.Read()
+                        rowLimit = e.PageRowCount
+                        While rowIndex < rowLimit AndAlso oReader.Read()
                             ' The values are reset for every row so that a null column cannot keep
                             ' the previous row's number. TryParse also leaves 0 when the text is
                             ' not a number.
@@ -112,7 +112,7 @@ Partial Public Class ActivityLogReport
                                                 }, False, False, False, "")
 
                             rowIndex += 1
-                            ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / Le * 100))
+                            ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / rowLimit * 100))
                             If ReportHost.DisplayCancel Then Exit While
                         End While
                     Catch ex As Exception
@@ -170,7 +170,7 @@ Partial Public Class ActivityLogReport
         Dim connString As System.Text.StringBuilder
         Dim sSQL As String
         Dim rowIndex As Long = 0
-        Dim Le As Long = 0
+        Dim rowLimit As Long = 0
         Dim buff As Boolean = False
         Dim dbPath As String = ExportTemplateWizard.ReportStrings.GroupedAuditDbPath()
         Dim nLevel As Integer = 0
@@ -212,14 +212,14 @@ Partial Public Class ActivityLogReport
 
 
         rowIndex = 0
-        Le = nTotCount
+        rowLimit = nTotCount
         Try
             e.TotalRowCount = nTotCount
             e.OnPrepare()
 
             ReportHost.ProcessStarted(True)
 
-            If buff And Le > 0 And Not oReader Is Nothing Then
+            If buff And rowLimit > 0 And Not oReader Is Nothing Then
                 ' Only a PagedReportWriter gets OnBeginPage and OnEndPage calls. Other writers get
                 ' plain AddRow calls.
                 If TypeOf e Is PagedReportWriter Then
@@ -229,12 +229,12 @@ Partial Public Class ActivityLogReport
 
                             e.OnBeginPage()
                             rowIndex = 0
-                            Le = e.PageRowCount
+                            rowLimit = e.PageRowCount
                             Dim Increment As Integer = 0
 
                             ' Null Source and Target columns get default texts. All other null
                             ' columns become empty strings.
-                            While rowIndex < Le AndAlso oReader.Read()
+                            While rowIndex < rowLimit AndAlso oReader.Read()
                                 e.AddRow(New Object() {
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn())),
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn())),
@@ -247,7 +247,7 @@ Partial Public Class ActivityLogReport
                                            False, False, Increment = -5, "")
                                 rowIndex += 1
 
-                                ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / Le * 100))
+                                ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / rowLimit * 100))
                                 If ReportHost.DisplayCancel Then Exit While
                             End While
 
@@ -265,10 +265,10 @@ Partial Public Class ActivityLogReport
                         If ReportHost.DisplayCancel Then Exit While
                     End While
                 Else
-                    ' rowIndex and Le still hold 0 and the total count from above. This single pass
+                    ' rowIndex and rowLimit still hold 0 and the total count from above. This single pass
                     ' therefore reads at most the number of rows the count query returned, and the
                     ' percentage runs over the whole report.
-                    While rowIndex < Le AndAlso oReader.Read()
+                    While rowIndex < rowLimit AndAlso oReader.Read()
                         e.AddRow(New Object() {
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.UserNameColumn())),
                                            IIf(oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn()) Is System.DBNull.Value, "", oReader.Item(ExportTemplateWizard.ReportStrings.ActionColumn())),
@@ -281,7 +281,7 @@ Partial Public Class ActivityLogReport
                                            False, False, False, "")
                         rowIndex += 1
 
-                        ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / Le * 100))
+                        ReportHost.ProcessPercentage(e.ProcessText, CInt(rowIndex / rowLimit * 100))
                         If ReportHost.DisplayCancel Then Exit While
                     End While
                 End If
