@@ -88,7 +88,7 @@ Partial Public Class MappingSettingsForm
     'Linkbutton click will fetch the SPSite columns
     Private Sub ImportSharePointColumns(e As Object, h As EventArgs)
 
-        Dim Ty As New LoginForm(False, String.Empty, String.Empty, True)
+        Dim columnPicker As New LoginForm(False, String.Empty, String.Empty, True)
         Dim coll As New List(Of String)()
         ' Existing lines are trimmed before comparison, so a picked library that is already listed
         ' is not appended again.
@@ -99,8 +99,8 @@ Partial Public Class MappingSettingsForm
         'Clear the columnstore
         columnStore = ColumnStoreManager.[New]()
 
-        If Ty.ShowDialog(Me) = DialogResult.OK Then
-            For Each s As String In Ty.CheckedLibraries.Keys
+        If columnPicker.ShowDialog(Me) = DialogResult.OK Then
+            For Each s As String In columnPicker.CheckedLibraries.Keys
                 If coll.Contains(s) = False Then
                     ' Each new name is followed by the separator, which keeps the next append on
                     ' its own line.
