@@ -172,15 +172,15 @@ Public Partial Class MigrationRulesPage
 
                 Dim cnt As Int32 = 0
                 For Each mdr As Model.MigrationRules In _migrationTaskSettings.FolderMetadataRules
-                    Dim rsi As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
+                    Dim migrationRule As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
                     ' A folder or item rule may carry one sub-rule. It is copied into SubRuleData
                     ' so Save can rebuild a MetadataSubRules from it.
                     If Not mdr.SubRules Is Nothing Then
-                        rsi.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
+                        migrationRule.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
                                                     mdr.SubRules.Operator, mdr.SubRules.Value, _
                                                      mdr.SubRules.Type, mdr.SubRules.Relation)
                     End If
-                    FolderRulesBox.Items.Add(rsi)
+                    FolderRulesBox.Items.Add(migrationRule)
                     cnt += 1
                 Next
                 If _migrationTaskSettings.FolderRuleSettings.MigrateIfRuleSatisfied Then
@@ -216,14 +216,14 @@ Public Partial Class MigrationRulesPage
                 Dim cnt As Int32 = 0
                 Me.MetadataTabs.TabPages(3).Text = Strings2.gep
                 For Each mdr As Model.MigrationRules In _migrationTaskSettings.ItemMetadataRules
-                    Dim rsi As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
+                    Dim migrationRule As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
                     If Not mdr.SubRules Is Nothing Then
-                        rsi.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
+                        migrationRule.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
                                                     mdr.SubRules.Operator, mdr.SubRules.Value, _
                                                      mdr.SubRules.Type, mdr.SubRules.Relation)
                     End If
 
-                    ItemRulesBox.Items.Add(rsi)
+                    ItemRulesBox.Items.Add(migrationRule)
                     cnt += 1
                 Next
                 If _migrationTaskSettings.ItemRuleSettings.MigrateIfRuleSatisfied Then
@@ -283,12 +283,12 @@ Public Partial Class MigrationRulesPage
                 ' Each level's ApplyMigrationCondition is reset to False before its list is
                 ' rebuilt, so switching back to copy-everything stores False for that level.
                 Me._webRuleSettings.ApplyMigrationCondition = True
-                For Each rsi As RuleItem In WebRulesBox.Items
-                    webRuleSettings = New Model.MigrationRules(rsi.DisplayName, rsi.Name)
-                    If Not rsi.SubItem Is Nothing Then
-                        webRuleSettings.SubRules = New Model.MetadataSubRules(rsi.SubItem.DisplayName, rsi.SubItem.InternalName, _
-                                                    rsi.SubItem.Operator, rsi.SubItem.Value, _
-                                                     rsi.SubItem.Type, rsi.SubItem.Relation)
+                For Each migrationRule As RuleItem In WebRulesBox.Items
+                    webRuleSettings = New Model.MigrationRules(migrationRule.DisplayName, migrationRule.Name)
+                    If Not migrationRule.SubItem Is Nothing Then
+                        webRuleSettings.SubRules = New Model.MetadataSubRules(migrationRule.SubItem.DisplayName, migrationRule.SubItem.InternalName, _
+                                                    migrationRule.SubItem.Operator, migrationRule.SubItem.Value, _
+                                                     migrationRule.SubItem.Type, migrationRule.SubItem.Relation)
                     End If
 
                     Me.m_webMetadataRules.Add(webRuleSettings)
@@ -298,12 +298,12 @@ Public Partial Class MigrationRulesPage
             Me._listRuleSettings.ApplyMigrationCondition = False
             If (ListConditionalRadio.Checked And ListRulesBox.Items.Count > 0) Then
                 Me._listRuleSettings.ApplyMigrationCondition = True
-                For Each rsi As RuleItem In ListRulesBox.Items
-                    listRuleSettings = New Model.MigrationRules(rsi.DisplayName, rsi.Name)
-                    If Not rsi.SubItem Is Nothing Then
-                        listRuleSettings.SubRules = New Model.MetadataSubRules(rsi.SubItem.DisplayName, rsi.SubItem.InternalName, _
-                                                    rsi.SubItem.Operator, rsi.SubItem.Value, _
-                                                     rsi.SubItem.Type, rsi.SubItem.Relation)
+                For Each migrationRule As RuleItem In ListRulesBox.Items
+                    listRuleSettings = New Model.MigrationRules(migrationRule.DisplayName, migrationRule.Name)
+                    If Not migrationRule.SubItem Is Nothing Then
+                        listRuleSettings.SubRules = New Model.MetadataSubRules(migrationRule.SubItem.DisplayName, migrationRule.SubItem.InternalName, _
+                                                    migrationRule.SubItem.Operator, migrationRule.SubItem.Value, _
+                                                     migrationRule.SubItem.Type, migrationRule.SubItem.Relation)
                     End If
 
                     Me.m_listMetadataRules.Add(listRuleSettings)
@@ -313,12 +313,12 @@ Public Partial Class MigrationRulesPage
             Me._folderRuleSettings.ApplyMigrationCondition = False
             If (FolderConditionalRadio.Checked And FolderRulesBox.Items.Count > 0) Then
                 Me._folderRuleSettings.ApplyMigrationCondition = True
-                For Each rsi As RuleItem In FolderRulesBox.Items
-                    folderRuleSettings = New Model.MigrationRules(rsi.DisplayName, rsi.Name)
-                    If Not rsi.SubItem Is Nothing Then
-                        folderRuleSettings.SubRules = New Model.MetadataSubRules(rsi.SubItem.DisplayName, rsi.SubItem.InternalName, _
-                                                    rsi.SubItem.Operator, rsi.SubItem.Value, _
-                                                     rsi.SubItem.Type, rsi.SubItem.Relation)
+                For Each migrationRule As RuleItem In FolderRulesBox.Items
+                    folderRuleSettings = New Model.MigrationRules(migrationRule.DisplayName, migrationRule.Name)
+                    If Not migrationRule.SubItem Is Nothing Then
+                        folderRuleSettings.SubRules = New Model.MetadataSubRules(migrationRule.SubItem.DisplayName, migrationRule.SubItem.InternalName, _
+                                                    migrationRule.SubItem.Operator, migrationRule.SubItem.Value, _
+                                                     migrationRule.SubItem.Type, migrationRule.SubItem.Relation)
                     End If
 
                     Me.m_folderMetadataRules.Add(folderRuleSettings)
@@ -328,12 +328,12 @@ Public Partial Class MigrationRulesPage
             Me._itemRuleSettings.ApplyMigrationCondition = False
             If (ItemConditionalRadio.Checked) Then
                 Me._itemRuleSettings.ApplyMigrationCondition = True
-                For Each rsi As RuleItem In ItemRulesBox.Items
-                    itemRuleSettings = New Model.MigrationRules(rsi.DisplayName, rsi.Name)
-                    If Not rsi.SubItem Is Nothing Then
-                        itemRuleSettings.SubRules = New Model.MetadataSubRules(rsi.SubItem.DisplayName, rsi.SubItem.InternalName, _
-                                                    rsi.SubItem.Operator, rsi.SubItem.Value, _
-                                                     rsi.SubItem.Type, rsi.SubItem.Relation)
+                For Each migrationRule As RuleItem In ItemRulesBox.Items
+                    itemRuleSettings = New Model.MigrationRules(migrationRule.DisplayName, migrationRule.Name)
+                    If Not migrationRule.SubItem Is Nothing Then
+                        itemRuleSettings.SubRules = New Model.MetadataSubRules(migrationRule.SubItem.DisplayName, migrationRule.SubItem.InternalName, _
+                                                    migrationRule.SubItem.Operator, migrationRule.SubItem.Value, _
+                                                     migrationRule.SubItem.Type, migrationRule.SubItem.Relation)
                     End If
 
                     Me.m_itemMetadataRules.Add(itemRuleSettings)
