@@ -412,15 +412,15 @@ Public Partial Class MigrationRulesPage
 
                 For Each mdr As Model.MigrationRules In _migrationTaskSettings.WebMetadataRules
 
-                    Dim fg As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
+                    Dim newRule As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
 
                     If Not mdr.SubRules Is Nothing Then
-                        fg.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
+                        newRule.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
                                                     mdr.SubRules.Operator, mdr.SubRules.Value, _
                                                      mdr.SubRules.Type, mdr.SubRules.Relation)
                     End If
 
-                    Me.WebRulesBox.Items.Add(fg)
+                    Me.WebRulesBox.Items.Add(newRule)
                 Next
                 ' The web level uses its own pair of status strings, while list, folder and item
                 ' share one pair.
@@ -456,15 +456,15 @@ Public Partial Class MigrationRulesPage
 
                 For Each mdr As Model.MigrationRules In _migrationTaskSettings.ListMetadataRules
 
-                    Dim fg As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
+                    Dim newRule As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
 
                     If Not mdr.SubRules Is Nothing Then
-                        fg.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
+                        newRule.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
                                                     mdr.SubRules.Operator, mdr.SubRules.Value, _
                                                      mdr.SubRules.Type, mdr.SubRules.Relation)
                     End If
 
-                    Me.ListRulesBox.Items.Add(fg)
+                    Me.ListRulesBox.Items.Add(newRule)
                 Next
                 If _migrationTaskSettings.ListRuleSettings.MigrateIfRuleSatisfied Then
                     ListStatusLabel.Text = Strings2.gea
@@ -494,15 +494,15 @@ Public Partial Class MigrationRulesPage
 
                 For Each mdr As Model.MigrationRules In _migrationTaskSettings.FolderMetadataRules
 
-                    Dim fg As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
+                    Dim newRule As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
 
                     If Not mdr.SubRules Is Nothing Then
-                        fg.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
+                        newRule.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
                                                     mdr.SubRules.Operator, mdr.SubRules.Value, _
                                                      mdr.SubRules.Type, mdr.SubRules.Relation)
                     End If
 
-                    Me.FolderRulesBox.Items.Add(fg)
+                    Me.FolderRulesBox.Items.Add(newRule)
                 Next
                 If _migrationTaskSettings.FolderRuleSettings.MigrateIfRuleSatisfied Then
                     FolderStatusLabel.Text = Strings2.gea
@@ -534,15 +534,15 @@ Public Partial Class MigrationRulesPage
 
                 For Each mdr As Model.MigrationRules In _migrationTaskSettings.ItemMetadataRules
 
-                    Dim fg As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
+                    Dim newRule As New RuleItem(mdr.DisplayRule, mdr.InternalRule)
 
                     If Not mdr.SubRules Is Nothing Then
-                        fg.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
+                        newRule.SubItem = New SubRuleData(mdr.SubRules.DisplayName, mdr.SubRules.InternalName, _
                                                     mdr.SubRules.Operator, mdr.SubRules.Value, _
                                                      mdr.SubRules.Type, mdr.SubRules.Relation)
                     End If
 
-                    Me.ItemRulesBox.Items.Add(fg)
+                    Me.ItemRulesBox.Items.Add(newRule)
                 Next
                 If _migrationTaskSettings.ItemRuleSettings.MigrateIfRuleSatisfied Then
                     ItemStatusLabel.Text = Strings2.gea
