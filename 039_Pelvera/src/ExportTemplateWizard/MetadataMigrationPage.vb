@@ -368,11 +368,11 @@ Public Partial Class MetadataMigrationPage
                 Me._itemMigrationResourceSetting.ApplyMigrationCondition = ItemApplyRadio.Checked
                 'Adding rules to TaskSettings
                 For Each cmr As RuleListItem In Me.ItemRulesBox.Items
-                    Dim amr As Pelvera.XPlica.Exporting.Model.MigrationRules = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
+                    Dim itemRule As Pelvera.XPlica.Exporting.Model.MigrationRules = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
                     If cmr.SubRule IsNot Nothing Then
-                        amr.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
+                        itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
                     End If
-                    Me._itemMigrationRules.Add(amr)
+                    Me._itemMigrationRules.Add(itemRule)
                 Next
 
             End If
