@@ -327,12 +327,12 @@ Public Partial Class MetadataMigrationPage
                 'Setting Criteria Handling to Task-Condition level property 
                 Me._listMigrationResourceSetting.ApplyMigrationCondition = ListApplyRadio.Checked
                 'Adding rules to TaskSettings
-                For Each cmr As RuleListItem In Me.ListRulesBox.Items
+                For Each boxItem As RuleListItem In Me.ListRulesBox.Items
                     ' The sub-rule is copied only when present; a rule without one is saved with
                     ' SubRules left as the constructor set it.
-                    listRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
-                    If cmr.SubRule IsNot Nothing Then
-                        listRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
+                    listRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(boxItem.DisplayRule, boxItem.InternalRule)
+                    If boxItem.SubRule IsNot Nothing Then
+                        listRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(boxItem.SubRule.DisplayName, boxItem.SubRule.InternalName, boxItem.SubRule.Criteria, boxItem.SubRule.Value, boxItem.SubRule.ValueType, boxItem.SubRule.Relation)
                     End If
                     ' The rule goes into the list captured in the constructor; this matches the
                     ' cleared list only if TaskSettings hands back the same list instance.
@@ -349,10 +349,10 @@ Public Partial Class MetadataMigrationPage
                 'Setting Criteria Handling to Task-Condition level property 
                 Me._folderMigrationResourceSetting.ApplyMigrationCondition = FolderApplyRadio.Checked
                 'Adding rules to TaskSettings
-                For Each cmr As RuleListItem In Me.FolderRulesBox.Items
-                    folderRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
-                    If cmr.SubRule IsNot Nothing Then
-                        folderRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
+                For Each boxItem As RuleListItem In Me.FolderRulesBox.Items
+                    folderRule = New Pelvera.XPlica.Exporting.Model.MigrationRules(boxItem.DisplayRule, boxItem.InternalRule)
+                    If boxItem.SubRule IsNot Nothing Then
+                        folderRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(boxItem.SubRule.DisplayName, boxItem.SubRule.InternalName, boxItem.SubRule.Criteria, boxItem.SubRule.Value, boxItem.SubRule.ValueType, boxItem.SubRule.Relation)
                     End If
                     Me._folderMigrationRules.Add(folderRule)
                 Next
@@ -367,10 +367,10 @@ Public Partial Class MetadataMigrationPage
                 'Setting Criteria Handling to Task-Condition level property 
                 Me._itemMigrationResourceSetting.ApplyMigrationCondition = ItemApplyRadio.Checked
                 'Adding rules to TaskSettings
-                For Each cmr As RuleListItem In Me.ItemRulesBox.Items
-                    Dim itemRule As Pelvera.XPlica.Exporting.Model.MigrationRules = New Pelvera.XPlica.Exporting.Model.MigrationRules(cmr.DisplayRule, cmr.InternalRule)
-                    If cmr.SubRule IsNot Nothing Then
-                        itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(cmr.SubRule.DisplayName, cmr.SubRule.InternalName, cmr.SubRule.Criteria, cmr.SubRule.Value, cmr.SubRule.ValueType, cmr.SubRule.Relation)
+                For Each boxItem As RuleListItem In Me.ItemRulesBox.Items
+                    Dim itemRule As Pelvera.XPlica.Exporting.Model.MigrationRules = New Pelvera.XPlica.Exporting.Model.MigrationRules(boxItem.DisplayRule, boxItem.InternalRule)
+                    If boxItem.SubRule IsNot Nothing Then
+                        itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(boxItem.SubRule.DisplayName, boxItem.SubRule.InternalName, boxItem.SubRule.Criteria, boxItem.SubRule.Value, boxItem.SubRule.ValueType, boxItem.SubRule.Relation)
                     End If
                     Me._itemMigrationRules.Add(itemRule)
                 Next
