@@ -149,7 +149,7 @@ Namespace ReferenceSelection
 
     Partial Public Class ReferenceSettingsDialog
 
-        Private ppyWz As IRemoteSessionSource
+        Private sessionSource As IRemoteSessionSource
         Private referenceTemplates As TemplateCatalog
         Private currentList As ListDataResult
         Private currentListResult As RemoteListResultWithFields

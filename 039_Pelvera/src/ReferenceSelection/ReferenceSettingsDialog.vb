@@ -463,8 +463,8 @@ Partial Public Class ReferenceSettingsDialog
             Dim objectType As RemoteObjectType = Nothing
             Dim client As SiteClient = New SiteClient(Me.credentials, ContextFactory.zy())
 
-            Me.ppyWz = client.ConnectToWeb(webUrl, "")
-            response = CType(Me.ppyWz.__n86160922911807d518cf89cb(webUrl, objectType), RemoteResponse)
+            Me.sessionSource = client.ConnectToWeb(webUrl, "")
+            response = CType(Me.sessionSource.__n86160922911807d518cf89cb(webUrl, objectType), RemoteResponse)
 
             ' List results are used as they are. For form results, the fields are taken from the
             ' returned form data.
@@ -518,7 +518,7 @@ Partial Public Class ReferenceSettingsDialog
     ''' </summary>
     Public WriteOnly Property ResultSource() As IRemoteSessionSource
         Set(ByVal value As IRemoteSessionSource)
-            Me.ppyWz = value
+            Me.sessionSource = value
         End Set
     End Property
 
