@@ -16,7 +16,7 @@ Partial Public Class MappingSettingsForm
 
     ''' <summary>
     ''' Runs one background action chosen by the key from e.jpY74(). What each position in
-    ''' e.nDYHUZ() holds depends on the case, so callers must pack the argument array to match the
+    ''' e.GetArguments() holds depends on the case, so callers must pack the argument array to match the
     ''' key they send.
     ''' </summary>
     Private Sub HandleActionRequest(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs)
@@ -28,10 +28,10 @@ Partial Public Class MappingSettingsForm
                     BuildReportText()
                     ' Argument 0 is a flag. When it is False, arguments 1 to 7 must all be
                     ' TreeNode values (or Nothing), or the CType conversions throw.
-                    If CBool(e.nDYHUZ()(0)) Then
+                    If CBool(e.GetArguments()(0)) Then
                         ShowReport(True, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Else
-                        ShowReport(False, CType(e.nDYHUZ()(1), TreeNode), CType(e.nDYHUZ()(2), TreeNode), CType(e.nDYHUZ()(3), TreeNode), CType(e.nDYHUZ()(4), TreeNode), CType(e.nDYHUZ()(5), TreeNode), CType(e.nDYHUZ()(6), TreeNode), CType(e.nDYHUZ()(7), TreeNode))
+                        ShowReport(False, CType(e.GetArguments()(1), TreeNode), CType(e.GetArguments()(2), TreeNode), CType(e.GetArguments()(3), TreeNode), CType(e.GetArguments()(4), TreeNode), CType(e.GetArguments()(5), TreeNode), CType(e.GetArguments()(6), TreeNode), CType(e.GetArguments()(7), TreeNode))
                     End If
                     CompleteReport()
                 End If
@@ -80,7 +80,7 @@ Partial Public Class MappingSettingsForm
                         filter = New NodeFilter(serverUrl, RemotingRequestBuilder.BuildRequestName(), userCredentials, StsProvider.Office365, Me.FindForm())
                     End If
                     Dim connection As __n9571a7e38acef1757c493517.SiteConnection = filter.ConnectToWeb(siteUrl, "", Nothing)
-                    Dim targetView As ListView = CType(e.nDYHUZ()(0), ListView)
+                    Dim targetView As ListView = CType(e.GetArguments()(0), ListView)
                     ' Clearing between BeginUpdate and EndUpdate repaints the view once, not once
                     ' per removed item.
                     targetView.BeginUpdate()
@@ -88,7 +88,7 @@ Partial Public Class MappingSettingsForm
                     targetView.EndUpdate()
                     ' The collector gets the same ListView, so the lists fetched by GetLists land
                     ' in the view that was just cleared.
-                    Dim collector As New ItemCollector(connection.__n35486bd99d56c30be7b46863(), connection.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede(), ListDefinitions.DefinitionType.List, Me, CType(e.nDYHUZ()(0), ListView))
+                    Dim collector As New ItemCollector(connection.__n35486bd99d56c30be7b46863(), connection.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede(), ListDefinitions.DefinitionType.List, Me, CType(e.GetArguments()(0), ListView))
                     filter.SendRequest(RequestType.GetLists, collector, True, "")
                 Catch ex As Exception
                     Dim errorDialog As New ErrorDialog()

@@ -387,7 +387,7 @@ Namespace WizardViews
     Partial Public Class StatusEventArgs
 
         ''' <summary>The arguments the screen packed with its command key.</summary>
-        Public Function nDYHUZ() As Object()
+        Public Function GetArguments() As Object()
             Return CType(Argument, Object())
         End Function
 
