@@ -10,7 +10,7 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace ListUpdaterEngine
 {
-    using FolderItem = __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+    using FolderItem = __n9571a7e38acef1757c493517.LibraryFolder;
     using FieldDefinition = __n9571a7e38acef1757c493517.RemoteListField;
     using DocumentItem = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
     using ContentItem = __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;

@@ -17,7 +17,7 @@ namespace ListUpdaterEngine
 		/// columns of two further types. Each step appends its errors to MetadataValidationMessage and raises ubryP,
 		/// so errors from earlier steps are kept rather than replaced.
 		/// </summary>
-		private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.LibraryFolder e)
 		{
 			DataRow[] array = null;
 			// Only the first matching row is used from here on; any other matches for the same
@@ -274,7 +274,7 @@ namespace ListUpdaterEngine
 			array = null;
 		}
 
-		private void CheckRequiredAttributes(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private void CheckRequiredAttributes(__n9571a7e38acef1757c493517.LibraryFolder e)
 		{
 			// Ends the accumulated error text with a separator before adding required-column
 			// errors.
@@ -319,7 +319,7 @@ namespace ListUpdaterEngine
 		/// Returns true when the attribute value is null, empty, or cannot be read; a failed lookup
 		/// counts as empty so the column is reported as missing.
 		/// </summary>
-		private bool IsAttributeValueEmpty(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, string h)
+		private bool IsAttributeValueEmpty(__n9571a7e38acef1757c493517.LibraryFolder e, string h)
 		{
 			bool result = true;
 			try
@@ -339,7 +339,7 @@ namespace ListUpdaterEngine
 		/// set by ApplyFolderMetadata. Returns false when the item should be skipped because a rule
 		/// failed, an error occurred, or a required value is missing.
 		/// </summary>
-		private bool mt(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private bool mt(__n9571a7e38acef1757c493517.LibraryFolder e)
 		{
 			mr();
 			ng(e);
@@ -483,7 +483,7 @@ namespace ListUpdaterEngine
 			return true;
 		}
 
-		private string mm(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, __n9571a7e38acef1757c493517.RemoteListField h, string @as, out string by)
+		private string mm(__n9571a7e38acef1757c493517.LibraryFolder e, __n9571a7e38acef1757c493517.RemoteListField h, string @as, out string by)
 		{
 			string text = string.Empty;
 			string result = string.Empty;
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
 		/// If the preliminary check CheckServiceStatusForSystemDate returns text, it is reported as a warning and the option
 		/// switch is skipped.
 		/// </summary>
-		private void ApplyFolderDateMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		private void ApplyFolderDateMetadata(__n9571a7e38acef1757c493517.LibraryFolder e)
 		{
 			if (gn.Metadata.ImportFolderCreatedDate)
 			{

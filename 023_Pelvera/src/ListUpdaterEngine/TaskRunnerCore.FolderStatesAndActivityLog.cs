@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
         /// </summary>
         /// <param name="exportSource">The export file/folder properties</param>
         /// <returns>A boolean value indicating whether to proceed with the update or not.</returns>
-        private bool UpdateExportedFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a exportSource)
+        private bool UpdateExportedFolderMetadata(__n9571a7e38acef1757c493517.LibraryFolder exportSource)
         {
             // The return value is always true on every path here; callers treat it as "proceed
             // with the default update".
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
         /// This method is used to update the meta data for the given File/Folder item.
         /// </summary>
         /// <param name="exportSource">The export file/folder properties</param>
-        private void UpdateFolderItemMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a exportSource)
+        private void UpdateFolderItemMetadata(__n9571a7e38acef1757c493517.LibraryFolder exportSource)
         {
             try
             {
@@ -1033,14 +1033,14 @@ namespace ListUpdaterEngine
                     // previous item.
                     jo = string.Empty;  // reset server file url
                     jp = string.Empty;  // reset export URL
-                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a _exportFile;
+                    __n9571a7e38acef1757c493517.LibraryFolder _exportFile;
                     __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b _exportFolder;
 
                     // The exact type is compared, so a subclass of either type matches neither
                     // branch and both URLs stay empty.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(exportObject.GetType()))
+                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(exportObject.GetType()))
                     {
-                        _exportFile = exportObject as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                        _exportFile = exportObject as __n9571a7e38acef1757c493517.LibraryFolder;
                         // When the file equals gr's own item, the values come from gr, and jn is
                         // set only in this branch.
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model

@@ -854,7 +854,7 @@ namespace ListUpdaterEngine
                                 tmpFileDirectory = tmpFileDirectory.Substring(0, tmpFileDirectory.LastIndexOf(b.y.µ()));
                             }
 
-                            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a newList = gr.Ifpm9(tmpFileDirectory);
+                            __n9571a7e38acef1757c493517.LibraryFolder newList = gr.Ifpm9(tmpFileDirectory);
                             // A missing folder is only created when the CreateUnavailableFolders
                             // option is on. If ky cannot create it, the row gets -2 and the handle
                             // is disposed before the loop moves on.

@@ -732,7 +732,7 @@ namespace ListUpdaterEngine
         /// Fills the suffixed import columns from the source record, converting each value to its
         /// column type. FillRuleRow is the same logic for a live row, with an added null check.
         /// </summary>
-        private void kq(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sqlColumn)
+        private void kq(__n9571a7e38acef1757c493517.LibraryFolder sqlColumn)
         {
             DateTime dtVal = DateTime.MinValue;
 

@@ -660,7 +660,7 @@ namespace ListUpdaterEngine
         /// Renames the item. A name that contains the forbidden text is rejected and only logged,
         /// and it still returns true. An empty or null name is also a successful no-op.
         /// </summary>
-        private bool ApplyItemName(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a listItem, string name)
+        private bool ApplyItemName(__n9571a7e38acef1757c493517.LibraryFolder listItem, string name)
         {
             bool succeeded = true;
             string errorDetail = string.Empty;
@@ -745,7 +745,7 @@ namespace ListUpdaterEngine
         /// Reads dates, paths and the two user names from a list item. The defaults set first
         /// remain when the item check fails or an exception is logged.
         /// </summary>
-        private void ReadItemProperties(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a listItem)
+        private void ReadItemProperties(__n9571a7e38acef1757c493517.LibraryFolder listItem)
         {
             this.itemCreatedDate = System.DateTime.Now;
             this.dr = System.DateTime.MinValue;

@@ -449,10 +449,10 @@ namespace ListUpdaterEngine
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
-                else if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(item.GetType()))
+                else if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(item.GetType()))
                 {
-                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a typedItem = null;
-                    typedItem = item as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                    __n9571a7e38acef1757c493517.LibraryFolder typedItem = null;
+                    typedItem = item as __n9571a7e38acef1757c493517.LibraryFolder;
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
@@ -528,7 +528,7 @@ namespace ListUpdaterEngine
             return error;
         }
 
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(__n9571a7e38acef1757c493517.LibraryFolder item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;

@@ -59,7 +59,7 @@ namespace ListUpdaterEngine {
         /// counts every call and hk counts only successful updates. Returns false to stop the
         /// caller when a delete or folder option says this item ends the run.
         /// </summary>
-        private bool ProcessItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string itemName, bool updateItem, double progressStep, bool isLibrary)
+        private bool ProcessItem(__n9571a7e38acef1757c493517.LibraryFolder item, string itemName, bool updateItem, double progressStep, bool isLibrary)
         {
             bool success = true;
             string errorMessage;
@@ -334,7 +334,7 @@ namespace ListUpdaterEngine {
         /// UpdateOrCreate asks the item, and every other action skips it. Null fields, other
         /// columns and exceptions all give false, so the column is then written.
         /// </summary>
-        private bool IsReferenceColumnSkipped(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.RemoteListField field)
+        private bool IsReferenceColumnSkipped(__n9571a7e38acef1757c493517.LibraryFolder item, __n9571a7e38acef1757c493517.RemoteListField field)
         {
             try
             {
@@ -367,7 +367,7 @@ namespace ListUpdaterEngine {
         /// Fills the item's fields from one source row and returns the collected messages, or an
         /// empty string. changed is set by yIXDe when any field is written.
         /// </summary>
-        private string UpdateMetadataFromRow(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromRow(__n9571a7e38acef1757c493517.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
@@ -586,7 +586,7 @@ namespace ListUpdaterEngine {
         /// Outside ua mode every eligible column is handled. In ua mode only columns listed in fn
         /// are handled.
         /// </summary>
-        private string UpdateMetadataFromMapping(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromMapping(__n9571a7e38acef1757c493517.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
@@ -668,7 +668,7 @@ namespace ListUpdaterEngine {
         /// Fills fields from lookups. Only columns listed in HCi25 are handled, and values come
         /// from ku instead of the raw row cell.
         /// </summary>
-        private string UpdateMetadataFromLookup(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromLookup(__n9571a7e38acef1757c493517.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
@@ -1040,7 +1040,7 @@ namespace ListUpdaterEngine {
         /// For list items, only content types whose Id starts with aij are applied. Other
         /// matches give aik, and an unknown name gives ail.
         /// </summary>
-        private string SetContentType(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string contentTypeName)
+        private string SetContentType(__n9571a7e38acef1757c493517.LibraryFolder item, string contentTypeName)
         {
             string message = "";
             string fieldName = "";

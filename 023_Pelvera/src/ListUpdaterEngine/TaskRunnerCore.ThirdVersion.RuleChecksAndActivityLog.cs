@@ -764,9 +764,9 @@ namespace ListUpdaterEngine
 
                     // The check uses the exact runtime type, so derived types fall through all
                     // branches and leave the location and name empty.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(e.GetType()))
+                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(e.GetType()))
                     {
-                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sitem = e as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                        __n9571a7e38acef1757c493517.LibraryFolder sitem = e as __n9571a7e38acef1757c493517.LibraryFolder;
                         // The library's own root item takes its location, name and hd from fq
                         // instead of from item values.
                         if (sitem.Equals(fq.__n146b601a6eddf6b8feebfbba()))

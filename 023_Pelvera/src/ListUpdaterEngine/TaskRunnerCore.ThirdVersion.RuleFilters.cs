@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
         /// This overload matches the one above. Change both together so the row values stay the
         /// same for either item type.
         /// </summary>
-        private void SetFieldValues(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item)
+        private void SetFieldValues(__n9571a7e38acef1757c493517.LibraryFolder item)
         {
             DateTime dateTime = DateTime.MinValue;
 

@@ -547,7 +547,7 @@ namespace ListUpdaterEngine {
         /// from the source itself. The second time defaults to MinValue, not now, so an unloaded
         /// value can be told apart.
         /// </summary>
-        private void ij(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a source, bool useListItem) {
+        private void ij(__n9571a7e38acef1757c493517.LibraryFolder source, bool useListItem) {
             itemCreatedDate = System.DateTime.Now;
             en = System.DateTime.MinValue;
             itemAuthor = string.Empty;

@@ -346,7 +346,7 @@ namespace ListUpdaterEngine
                                 this.overwriteModifiedSettings)
                             {
                                 string tempSharepointUrlInstance = sharepointSiteDestination;
-                                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a targetFolderObject;
+                                __n9571a7e38acef1757c493517.LibraryFolder targetFolderObject;
                                 object remoteObject;
                                 Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType;
                                 // Trailing slashes and backslashes are removed so the folder
@@ -747,7 +747,7 @@ namespace ListUpdaterEngine
                     if (remoteObjectType == RequestManagement.RemoteObjectType.Folder)
                     {
                         this.sourceReferenceInstance = sharepointContentUrlInstance;
-                        this.targetFolder = objectInstance as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                        this.targetFolder = objectInstance as __n9571a7e38acef1757c493517.LibraryFolder;
                     }
                     else if (remoteObjectType == RequestManagement.RemoteObjectType.Site)
                     {
@@ -805,7 +805,7 @@ namespace ListUpdaterEngine
         private bool ResolveCreateTarget(ref object sharepointUrlTemp, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType)
         {
             string folderTargetUrl = string.Empty;
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a parentFolderObject = this.targetFolder;
+            __n9571a7e38acef1757c493517.LibraryFolder parentFolderObject = this.targetFolder;
             if (!string.IsNullOrEmpty(this.currentContextUrl))
             {
                 folderTargetUrl = string.Concat(this.targetFolder.GetUrl(), u.с(), this.currentContextUrl);
@@ -851,9 +851,9 @@ namespace ListUpdaterEngine
         /// </summary>
         internal bool ProcessCurrentItem()
         {
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folderObject = null;
+            __n9571a7e38acef1757c493517.LibraryFolder folderObject = null;
             Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType = RequestManagement.RemoteObjectType.None;
-            List<__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a.__n170fc4542b4ec625ab159f61> mergedPathReferenceList = null;
+            List<__n9571a7e38acef1757c493517.LibraryFolder.__n170fc4542b4ec625ab159f61> mergedPathReferenceList = null;
             object sharepointUrlTemp_ = null;
             bool isTopLevelItemsOnly = false;
             this.destinationReference = this.referenceType;
@@ -935,7 +935,7 @@ namespace ListUpdaterEngine
                 {
                     // An exception on one matched item is logged and the rest still run. A false
                     // result from ProcessTarget stops the loop.
-                    foreach (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a.__n170fc4542b4ec625ab159f61 progressDocKITInstance in mergedPathReferenceList)
+                    foreach (__n9571a7e38acef1757c493517.LibraryFolder.__n170fc4542b4ec625ab159f61 progressDocKITInstance in mergedPathReferenceList)
                     {
                         try
                         {
@@ -968,7 +968,7 @@ namespace ListUpdaterEngine
         /// order: processing stopped, then user abort, then the application health or evaluation
         /// limit. Returns false on cancellation, evaluation limit or an exception.
         /// </summary>
-        private bool ProcessTarget(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folderObject, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType, object targetPathInstance, bool isTopLevelItemsOnly)
+        private bool ProcessTarget(__n9571a7e38acef1757c493517.LibraryFolder folderObject, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType, object targetPathInstance, bool isTopLevelItemsOnly)
         {
             bool fileProcessStatus = true;
             __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a retrievedFolder = null;
@@ -977,7 +977,7 @@ namespace ListUpdaterEngine
             {
                 if (sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Folder || sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site)
                 {
-                    folderObject = sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site ? this.progressDocKITAPI.GetRootFolder() : targetPathInstance as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                    folderObject = sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site ? this.progressDocKITAPI.GetRootFolder() : targetPathInstance as __n9571a7e38acef1757c493517.LibraryFolder;
                     ProcessFolder(this.itemActionOptions, folderObject, (this.progressDocKITAPI.GetBaseType() != 1), isTopLevelItemsOnly);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }

@@ -25,7 +25,7 @@ namespace ListUpdaterEngine
         /// taken from Item. The version, date, user, approval and reset steps all run only when the
         /// action is not Delete.
         /// </summary>
-        private void UpdateColumnsTable(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item, bool isFolder)
+        private void UpdateColumnsTable(__n9571a7e38acef1757c493517.LibraryFolder Item, bool isFolder)
         {
             DataRow[] rowItem = null;
             // When no row matches, rowItem is null or empty; the item is then treated as a list
@@ -383,7 +383,7 @@ namespace ListUpdaterEngine
         /// Adds a "+ name" line to _UpdateStatus for each rule column that is in the metadata list,
         /// has an empty GetDefaultValue value, is not a mapped value, and is empty on the item.
         /// </summary>
-        private void ConflictingColumnsList(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item)
+        private void ConflictingColumnsList(__n9571a7e38acef1757c493517.LibraryFolder Item)
         {
             // The status is ended with a newline first so that the conflict lines start on their
             // own line.
@@ -445,7 +445,7 @@ namespace ListUpdaterEngine
         /// Returns true when the named column is null or empty on the item; if reading the column
         /// throws, it also returns true, so the column is counted as conflicting.
         /// </summary>
-        private bool UsedByOtherConColumn(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item, string strOtherColName)
+        private bool UsedByOtherConColumn(__n9571a7e38acef1757c493517.LibraryFolder Item, string strOtherColName)
         {
             bool boolVal = true;
             try
@@ -545,7 +545,7 @@ namespace ListUpdaterEngine
         /// goes ahead. It returns false, after writing the item result, when the update is skipped
         /// or invalid; it returns true when the sync should continue.
         /// </summary>
-        private bool SharepointMetadataInitializeUpdateItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item, string strFilePath, bool isFolder)
+        private bool SharepointMetadataInitializeUpdateItem(__n9571a7e38acef1757c493517.LibraryFolder Item, string strFilePath, bool isFolder)
         {
             // The return value is discarded; only the call itself takes place.
             Item.__na125081a0ea7a5c88b26f709();
@@ -1297,7 +1297,7 @@ namespace ListUpdaterEngine
         /// Saves list item properties and always writes the item result, whether the save succeeds
         /// or fails.
         /// </summary>
-        private bool PrepareUpdateListItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item)
+        private bool PrepareUpdateListItem(__n9571a7e38acef1757c493517.LibraryFolder Item)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;

@@ -92,7 +92,7 @@ Namespace Dialogs
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() NameTextBox.Text.Trim())))
             Dim valid As Boolean = CBool(Me.Invoke(New ResultDelegate(Of Boolean)(Function() ValidateRemoteUrl(destinationPath))))
             If Not valid Then Return
-            Dim library As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a = shareDirectory.Ifpm9(destinationPath)
+            Dim library As __ncc4788e0565f8959b622c539.LibraryFolder = shareDirectory.Ifpm9(destinationPath)
             Dim listID As String = If(library Is Nothing, String.Empty, library.Library.GetID().ToString())
             Dim listTitle As String = If(library Is Nothing, String.Empty, library.Library.GetTitle())
             Dim sources As List(Of String) = CType(Me.Invoke(New ResultDelegate(Of List(Of String))(AddressOf SelectedSources)), List(Of String))

@@ -393,10 +393,10 @@ Namespace __ncc4788e0565f8959b622c539
         End Function
 
         ''' <summary>The library that holds a URL of the web, or Nothing.</summary>
-        Public Function Ifpm9(ByVal url As String) As __na01460f4534938b7c36e111a
-            Dim library As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(url)
+        Public Function Ifpm9(ByVal url As String) As LibraryFolder
+            Dim library As __n9571a7e38acef1757c493517.LibraryFolder = _web.Ifpm9(url)
             If library Is Nothing Then Return Nothing
-            Return New __na01460f4534938b7c36e111a(library.Library)
+            Return New LibraryFolder(library.Library)
         End Function
     End Class
 
@@ -422,13 +422,13 @@ Namespace __ncc4788e0565f8959b622c539
         End Function
 
         ''' <summary>The list as a folder of the tree.</summary>
-        Public Function __n146b601a6eddf6b8feebfbba() As __na01460f4534938b7c36e111a
-            Return New __na01460f4534938b7c36e111a(_list.RootFolder().Library)
+        Public Function __n146b601a6eddf6b8feebfbba() As LibraryFolder
+            Return New LibraryFolder(_list.RootFolder().Library)
         End Function
     End Class
 
     ''' <summary>A library (or folder) of the web.</summary>
-    Public Class __na01460f4534938b7c36e111a
+    Public Class LibraryFolder
         Private ReadOnly _library As Pelvera.Dockit.RemoteList
 
         Public Sub New(ByVal library As Pelvera.Dockit.RemoteList)
@@ -439,8 +439,8 @@ Namespace __ncc4788e0565f8959b622c539
         End Sub
 
         ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
-        Public Function __n599eb73049ecc196fe421b37() As System.Collections.ObjectModel.ReadOnlyCollection(Of __na01460f4534938b7c36e111a)
-            Return New System.Collections.ObjectModel.ReadOnlyCollection(Of __na01460f4534938b7c36e111a)(New List(Of __na01460f4534938b7c36e111a))
+        Public Function __n599eb73049ecc196fe421b37() As System.Collections.ObjectModel.ReadOnlyCollection(Of LibraryFolder)
+            Return New System.Collections.ObjectModel.ReadOnlyCollection(Of LibraryFolder)(New List(Of LibraryFolder))
         End Function
 
         Public Function RpBinZ() As String

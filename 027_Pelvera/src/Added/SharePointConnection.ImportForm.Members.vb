@@ -43,10 +43,10 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>The library that holds a destination path of this web, or Nothing.</summary>
-        Public Function Ifpm9(ByVal destinationPath As String) As __na01460f4534938b7c36e111a
+        Public Function Ifpm9(ByVal destinationPath As String) As LibraryFolder
             Dim path As Pelvera.Dockit.RemoteWeb = EnsureWeb(destinationPath)
             If Not path.TryGetList() Then Return Nothing
-            Return New __na01460f4534938b7c36e111a(path.GetList())
+            Return New LibraryFolder(path.GetList())
         End Function
 
         ''' <summary>Nothing is held beyond the connected web, whose lists are read again on each call.</summary>
@@ -79,13 +79,13 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>The list as a folder of the tree (its node's tag).</summary>
-        Public Function RootFolder() As __na01460f4534938b7c36e111a
-            Return New __na01460f4534938b7c36e111a(_library)
+        Public Function RootFolder() As LibraryFolder
+            Return New LibraryFolder(_library)
         End Function
     End Class
 
     ''' <summary>A library (or folder) of the destination web.</summary>
-    Public Class __na01460f4534938b7c36e111a
+    Public Class LibraryFolder
         Implements IDisposable
 
         Public Sub New(ByVal library As Pelvera.Dockit.RemoteList)
@@ -114,7 +114,7 @@ Namespace __n9571a7e38acef1757c493517
 
     ''' <summary>A folder's sub-folders.</summary>
     Public Class __nd5b5de99d2c183148bb68d4d
-        Inherits List(Of __na01460f4534938b7c36e111a)
+        Inherits List(Of LibraryFolder)
     End Class
 
 End Namespace
@@ -264,7 +264,7 @@ Namespace SharePointConnection
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() DestinationURLTextBox.Text.Trim())))
             If Not ValidateSourcePath(destinationPath) Then Return
             Dim library As Pelvera.Dockit.RemoteList = Nothing
-            Dim typed As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(destinationPath)
+            Dim typed As __n9571a7e38acef1757c493517.LibraryFolder = _web.Ifpm9(destinationPath)
             If typed IsNot Nothing Then library = typed.Library
             Dim listID As String = If(library Is Nothing, String.Empty, library.GetID().ToString())
             Dim listTitle As String = If(library Is Nothing, String.Empty, library.GetTitle())

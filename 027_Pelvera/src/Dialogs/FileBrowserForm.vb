@@ -1050,7 +1050,7 @@ Public Class FileBrowserForm
                 Strings2.cyk, Strings2.dat, ex.Message)
         End Try
     End Sub
-    Private Sub LoadRemoteFolders(ByVal parentNode As TreeNode, ByVal folder As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a)
+    Private Sub LoadRemoteFolders(ByVal parentNode As TreeNode, ByVal folder As __ncc4788e0565f8959b622c539.LibraryFolder)
         Dim found As Boolean = False
 
         taskRunner.__nf0af8cc65dc0498c2851cd99(True)
@@ -1059,8 +1059,8 @@ Public Class FileBrowserForm
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
             folder.xvePU()
-            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a) = folder.__n599eb73049ecc196fe421b37
-            For Each subFolder As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a In folder.__n599eb73049ecc196fe421b37
+            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of __ncc4788e0565f8959b622c539.LibraryFolder) = folder.__n599eb73049ecc196fe421b37
+            For Each subFolder As __ncc4788e0565f8959b622c539.LibraryFolder In folder.__n599eb73049ecc196fe421b37
                 Try
 
                     Dim folderNode As New TreeNode(subFolder.RpBinZ)
@@ -1267,7 +1267,7 @@ Public Class FileBrowserForm
     End Sub
     Private Function ValidateRemoteUrl(ByRef url As String) As Boolean
         Dim isValid As Boolean = False
-        Dim folder As __ncc4788e0565f8959b622c539.__na01460f4534938b7c36e111a = Nothing
+        Dim folder As __ncc4788e0565f8959b622c539.LibraryFolder = Nothing
 
         Try
             If Not String.IsNullOrEmpty(url) Then

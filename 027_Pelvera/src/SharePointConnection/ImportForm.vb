@@ -1027,7 +1027,7 @@ Public Class ImportForm
         End Try
     End Sub
 
-    Private Sub LoadFolders(ByVal node As TreeNode, ByVal list As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)
+    Private Sub LoadFolders(ByVal node As TreeNode, ByVal list As __n9571a7e38acef1757c493517.LibraryFolder)
         Dim LoadFirstLevelFolderNodeCount As Boolean = False ' To check whether the Tree node is already expanded or not
         processStatusUpdater.CanCancel = True
         processStatusUpdater.OnProcessStatusUpdate(UiText.dgh())
@@ -1039,7 +1039,7 @@ Public Class ImportForm
         Try
             list.Dispose()
             subFolders = list.__n599eb73049ecc196fe421b37()
-            For Each folders As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a In list.__n599eb73049ecc196fe421b37()
+            For Each folders As __n9571a7e38acef1757c493517.LibraryFolder In list.__n599eb73049ecc196fe421b37()
                 Try
                     child = New TreeNode(folders.RpBinZ())
                     child.ImageKey = UiText.dee()     ' -- Added for Folder Images
@@ -1281,7 +1281,7 @@ Public Class ImportForm
     Private Function ValidateSourcePath(ByRef strsourcepath As String) As Boolean
         Dim validatedpath As Boolean = False
         Dim existingPath As String
-        Dim array_collection As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a
+        Dim array_collection As __n9571a7e38acef1757c493517.LibraryFolder
         Try
             If Not String.IsNullOrEmpty(strsourcepath) Then
 

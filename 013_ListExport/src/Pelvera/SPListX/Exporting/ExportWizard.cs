@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the site metadata.
         /// </summary>
         /// <param name="sites">The sites.</param>
-        private void UpdateSiteMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sites)
+        private void UpdateSiteMetadata(__n9571a7e38acef1757c493517.LibraryFolder sites)
         {
             // Site fields are reset first so that a failed read keeps the defaults.
             // siteCreatedByLogin and siteModifiedByLogin are not reset, so a throw before the

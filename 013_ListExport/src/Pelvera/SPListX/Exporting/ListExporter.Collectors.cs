@@ -659,7 +659,7 @@ namespace Pelvera.SPListX.Exporting
                 __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
                 Boolean resultsPersisted = true;
 
-                __na01460f4534938b7c36e111a persistedViews = null;
+                LibraryFolder persistedViews = null;
                 try
                 {
                     // Same once-per-pass reset as in class j, driven by ms.

@@ -24,7 +24,7 @@ namespace Pelvera.SPListX.Exporting
             // A null parentItem gives Guid.Empty, and that value is passed on to pl and nw as the
             // parent id.
             System.Guid parentId = ((parentItem != null) ? parentItem.__n75d6f53eed260574c386292f() : System.Guid.Empty);
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a location = null;
+            __n9571a7e38acef1757c493517.LibraryFolder location = null;
             // Both dates start as the current time. They are used only if the source is not a
             // location, for example for item metadata, where they are set to the current time
             // again below.
@@ -57,9 +57,9 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The check uses an exact type match through GetType rather than "is", so a
                     // subclass of either type falls through both branches and location stays null.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(source.GetType()))
+                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(source.GetType()))
                     {
-                        location = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)source;
+                        location = (__n9571a7e38acef1757c493517.LibraryFolder)source;
 
                         createdDate = location.__n0fc594b1c5bd7c30c6eac959();
                         modifiedDate = location.__nd0fc033fe0615cbd05cb88c8();

@@ -86,7 +86,7 @@ namespace Pelvera.SPListX.Exporting
 		/// matters, because a later placeholder can match text put in by an earlier one, for
 		/// example an item name that contains placeholder text.
 		/// </summary>
-		private string GetAlternateFileName(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string fileName)
+		private string GetAlternateFileName(__n9571a7e38acef1757c493517.LibraryFolder item, string fileName)
 		{
 			string strValue = string.Empty;
 			try

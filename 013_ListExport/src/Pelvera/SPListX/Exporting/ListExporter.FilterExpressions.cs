@@ -742,7 +742,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same placeholder substitution, but it starts from the basic filter hv and writes the
         /// result to ia.
         /// </summary>
-        private void PrepareFilter(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        private void PrepareFilter(__n9571a7e38acef1757c493517.LibraryFolder e)
         {
             try
             {

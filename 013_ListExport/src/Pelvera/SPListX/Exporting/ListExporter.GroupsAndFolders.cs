@@ -171,7 +171,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private void GetChildCounts(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, ref bool hasItems, ref bool hasSubFolders)
+        private void GetChildCounts(__n9571a7e38acef1757c493517.LibraryFolder folder, ref bool hasItems, ref bool hasSubFolders)
         {
             try
             {
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
             string errorMessage = string.Empty;
             bool folderCreated = false, exportItemFolder = false;
             Guid itemId = listItem != null ? listItem.__n75d6f53eed260574c386292f() : Guid.Empty;
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = null;
+            __n9571a7e38acef1757c493517.LibraryFolder folder = null;
             DateTime createdDate = DateTime.Now;
             DateTime modifiedDate = DateTime.Now;
             string folderName;
@@ -239,9 +239,9 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(source.GetType()))
+                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(source.GetType()))
                     {
-                        folder = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)source;
+                        folder = (__n9571a7e38acef1757c493517.LibraryFolder)source;
                         createdDate = folder.__n0fc594b1c5bd7c30c6eac959();
                         modifiedDate = folder.__nd0fc033fe0615cbd05cb88c8();
                         exportItemFolder = false;

@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the folder and takes lookup values
         /// from the folder's XML element.
         /// </summary>
-        private void ns(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder)
+        private void ns(__n9571a7e38acef1757c493517.LibraryFolder folder)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
         /// Decides whether a folder is exported and, for folders whose content type id starts with
         /// bg.apd(), may prepare the package folder and write its metadata file.
         /// </summary>
-        public bool nw(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, string targetFolder, double size, System.Guid listId)
+        public bool nw(__n9571a7e38acef1757c493517.LibraryFolder folder, string targetFolder, double size, System.Guid listId)
         {
             bool export = false;
             oa(folder);

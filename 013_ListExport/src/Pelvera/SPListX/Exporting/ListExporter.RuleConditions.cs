@@ -820,7 +820,7 @@ namespace Pelvera.SPListX.Exporting
         /// Fills the placeholders in hf, which nn builds, and writes the result into hk. It does
         /// not touch LEjUr and adds no extra column-3 value.
         /// </summary>
-        private void pXiaR(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a source)
+        private void pXiaR(__n9571a7e38acef1757c493517.LibraryFolder source)
         {
             
             try

@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting
             // id is Guid.Empty when no flag object is passed. The view-export subfolder branch
             // further down requires a non-empty id.
             Guid id = listItemHasFolderStructureInformationFlag != null ? listItemHasFolderStructureInformationFlag.__n75d6f53eed260574c386292f() : Guid.Empty;
-            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a listItem = null;
+            __n9571a7e38acef1757c493517.LibraryFolder listItem = null;
             DateTime createdDate, modifiedDate;
             createdDate = DateTime.Now;
             modifiedDate = DateTime.Now;
@@ -55,9 +55,9 @@ namespace Pelvera.SPListX.Exporting
                     // falls through both branches. If obj matches neither, listItem stays null and
                     // the first dereference after this block throws. The outer catch logs that and
                     // the method still returns true.
-                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(obj.GetType()))
+                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(obj.GetType()))
                     {
-                        listItem = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)obj;
+                        listItem = (__n9571a7e38acef1757c493517.LibraryFolder)obj;
                         createdDate = listItem.__n0fc594b1c5bd7c30c6eac959();
                         modifiedDate = listItem.__nd0fc033fe0615cbd05cb88c8();
                         isViewItemsExport = false;
@@ -276,7 +276,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     dt = be.atx();
                                                 }
-                                                else if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(obj.GetType()))
+                                                else if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(obj.GetType()))
                                                 {
                                                     if (packageFolderCreated)
                                                     {

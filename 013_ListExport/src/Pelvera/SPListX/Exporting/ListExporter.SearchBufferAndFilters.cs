@@ -898,7 +898,7 @@ namespace Pelvera.SPListX.Exporting
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
-                                                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a file = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
+                                                __n9571a7e38acef1757c493517.LibraryFolder file = (__n9571a7e38acef1757c493517.LibraryFolder)remoteObject;
                                                 currentList = file.GetList();
                                                 ppyWz = currentList.GetWeb();
                                             }

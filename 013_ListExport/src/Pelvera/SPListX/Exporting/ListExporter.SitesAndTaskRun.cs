@@ -202,7 +202,7 @@ namespace Pelvera.SPListX.Exporting
                         // Establish Library for Processing
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
+                        __n9571a7e38acef1757c493517.LibraryFolder list = (__n9571a7e38acef1757c493517.LibraryFolder)remoteObject;
                         ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         kv = bg.ban();
                         lg = true;
@@ -469,7 +469,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
+                        __n9571a7e38acef1757c493517.LibraryFolder list = (__n9571a7e38acef1757c493517.LibraryFolder)remoteObject;
                         ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;

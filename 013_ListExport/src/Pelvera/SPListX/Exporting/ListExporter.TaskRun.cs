@@ -146,7 +146,7 @@ namespace Pelvera.SPListX.Exporting
                         azr = 1;
                         azs = 0;
 
-                        var eListViewManager = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)requestObject;
+                        var eListViewManager = (__n9571a7e38acef1757c493517.LibraryFolder)requestObject;
                         ObjectUrl = eListViewManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))

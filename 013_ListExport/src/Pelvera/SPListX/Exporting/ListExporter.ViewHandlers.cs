@@ -526,7 +526,7 @@ namespace Pelvera.SPListX.Exporting
 			public void Export(__nd9172e51a80f0712c934a77b itemResult)
 			{
 				bool success = true;
-				__na01460f4534938b7c36e111a foldeListItemr = null;
+				LibraryFolder foldeListItemr = null;
 				try
 				{
 					success = true;

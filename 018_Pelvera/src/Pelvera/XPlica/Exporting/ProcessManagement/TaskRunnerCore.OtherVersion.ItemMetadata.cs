@@ -165,7 +165,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// and the remote service is reachable, targetFolder is reassigned to the path of
         /// sourceFolder joined with fr.
         /// </summary>
-        private void G6XRp(string sourceName, r61hVZ.__na01460f4534938b7c36e111a sourceFolder, double progressStep, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem, ref r61hVZ.__na01460f4534938b7c36e111a targetFolder)
+        private void G6XRp(string sourceName, r61hVZ.LibraryFolder sourceFolder, double progressStep, ref r61hVZ.__n5b65c8d2f999be42dfda165b listItem, ref r61hVZ.LibraryFolder targetFolder)
         {
             bool succeeded = false;
             if (kr(listItem, sourceName, progressStep))
@@ -808,10 +808,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     la(file, field, value, out assignedValue, source);
                     file = null;
                 }
-                else if (typeof(r61hVZ.__na01460f4534938b7c36e111a).Equals(item.GetType()))
+                else if (typeof(r61hVZ.LibraryFolder).Equals(item.GetType()))
                 {
-                    r61hVZ.__na01460f4534938b7c36e111a folder = null;
-                    folder = item as r61hVZ.__na01460f4534938b7c36e111a;
+                    r61hVZ.LibraryFolder folder = null;
+                    folder = item as r61hVZ.LibraryFolder;
                     la(folder, field, value, out assignedValue, source);
                     folder = null;
                 }
@@ -892,7 +892,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return message;
         }
 
-        private string la(r61hVZ.__na01460f4534938b7c36e111a folder, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
+        private string la(r61hVZ.LibraryFolder folder, r61hVZ.RemoteListField field, string value, out string assignedValue, TaskRunnerCore.AssignMetadataFrom source)
         {
             string storedValue = string.Empty;
             string message = string.Empty;

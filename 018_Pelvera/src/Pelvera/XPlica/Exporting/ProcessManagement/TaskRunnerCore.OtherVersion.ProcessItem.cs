@@ -15,7 +15,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// and may be redirected by checkwhethercanimport or ProceedCopyingItem. If iscurrent is
         /// false, nothing is copied and the item counts as handled.
         /// </summary>
-        void ProcessItem(r61hVZ.__na01460f4534938b7c36e111a s_source, r61hVZ.__n5b65c8d2f999be42dfda165b s_list, r61hVZ.__na01460f4534938b7c36e111a s_root_dest, bool iscurrent, double total, out r61hVZ.__na01460f4534938b7c36e111a s_out_dest) {
+        void ProcessItem(r61hVZ.LibraryFolder s_source, r61hVZ.__n5b65c8d2f999be42dfda165b s_list, r61hVZ.LibraryFolder s_root_dest, bool iscurrent, double total, out r61hVZ.LibraryFolder s_out_dest) {
             bool result = false;
             bool is_error = false;
             bool is_folder_import_error = false;
@@ -662,7 +662,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// <summary>
         /// Import item external method
         /// </summary>
-        bool ImportItemContent(r61hVZ.__na01460f4534938b7c36e111a itemsettings, object spitemad) {
+        bool ImportItemContent(r61hVZ.LibraryFolder itemsettings, object spitemad) {
             bool back = true;
             System.IO.Stream item_contentdata = null;
             string item_Name = "";
