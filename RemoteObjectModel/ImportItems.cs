@@ -1,7 +1,7 @@
 // The items of a target list as the other version's importer (part 010: App.Importing's DocumentExporter halves,
 // CallContext, ResponseState, FolderQuery, SyncRequest) names them, missing from the first commit: a list item
 // (CallbackContracts.DocumentItem) is a folder (ContentItem) or a file (ContentFile) of a remote list
-// (__n91f896a55e0fb7e0201555a4), over 032's SharePoint object model like the rest of this model.
+// (SiteList), over 032's SharePoint object model like the rest of this model.
 using Pelvera.SharePoint.Remoting;
 using __n9571a7e38acef1757c493517;
 
@@ -10,15 +10,15 @@ namespace CallbackContracts
     /// <summary>A folder or file of a remote list.</summary>
     public abstract class DocumentItem
     {
-        private readonly __n91f896a55e0fb7e0201555a4 _list;
+        private readonly SiteList _list;
 
-        protected DocumentItem(__n91f896a55e0fb7e0201555a4 list)
+        protected DocumentItem(SiteList list)
         {
             _list = list;
         }
 
         /// <summary>The list that holds the item.</summary>
-        public __n91f896a55e0fb7e0201555a4 GetIdentity()
+        public SiteList GetIdentity()
         {
             return _list;
         }
@@ -38,7 +38,7 @@ namespace __n9571a7e38acef1757c493517
     {
         private readonly SPFolder _folder;
 
-        public ContentItem(__n91f896a55e0fb7e0201555a4 list, SPFolder folder) : base(list)
+        public ContentItem(SiteList list, SPFolder folder) : base(list)
         {
             _folder = folder;
         }
@@ -55,7 +55,7 @@ namespace __n9571a7e38acef1757c493517
     {
         private readonly SPFile _file;
 
-        public ContentFile(__n91f896a55e0fb7e0201555a4 list, SPFile file) : base(list)
+        public ContentFile(SiteList list, SPFile file) : base(list)
         {
             _file = file;
         }

@@ -3,7 +3,7 @@
 // of a list's field found by its name.
 namespace __n9571a7e38acef1757c493517
 {
-    public partial class __n91f896a55e0fb7e0201555a4
+    public partial class SiteList
     {
         /// <summary>The internal name of the list's field of that (display or internal) name; the name itself when the
         /// list has no such field.</summary>

@@ -5,18 +5,18 @@ using Pelvera.SharePoint.Remoting;
 
 namespace __n9571a7e38acef1757c493517
 {
-    public partial class __n91f896a55e0fb7e0201555a4
+    public partial class SiteList
     {
         /// <summary>The 032 list behind the remote list.</summary>
-        public static implicit operator SPList(__n91f896a55e0fb7e0201555a4 list)
+        public static implicit operator SPList(SiteList list)
         {
             return list != null ? list.List : null;
         }
 
         /// <summary>The 032 list as the run holds it.</summary>
-        public static implicit operator __n91f896a55e0fb7e0201555a4(SPList list)
+        public static implicit operator SiteList(SPList list)
         {
-            return list != null ? new __n91f896a55e0fb7e0201555a4(list) : null;
+            return list != null ? new SiteList(list) : null;
         }
     }
 }

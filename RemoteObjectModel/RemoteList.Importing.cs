@@ -3,7 +3,7 @@
 // commit.
 namespace __n9571a7e38acef1757c493517
 {
-    public partial class __n91f896a55e0fb7e0201555a4
+    public partial class SiteList
     {
         /// <summary>The list's URL, as the importer's activity entries name the library.</summary>
         public string __na125081a0ea7a5c88b26f709()

@@ -11,12 +11,12 @@ using Pelvera.SharePoint.Remoting;
 namespace __n9571a7e38acef1757c493517
 {
     /// <summary>A SharePoint list as the engines see it.</summary>
-    public partial class __n91f896a55e0fb7e0201555a4 : IDisposable
+    public partial class SiteList : IDisposable
     {
         private SPList _list;
         private RemoteFieldCollection _fields;
 
-        public __n91f896a55e0fb7e0201555a4(SPList list)
+        public SiteList(SPList list)
         {
             _list = list;
         }

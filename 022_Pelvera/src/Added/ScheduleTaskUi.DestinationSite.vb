@@ -21,7 +21,7 @@ Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
 Imports RemoteSite = __n9571a7e38acef1757c493517.ConnectedSiteInfo
-Imports RemoteListItem = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
+Imports RemoteListItem = __n9571a7e38acef1757c493517.SiteList
 Imports UpdatingTaskSettings = Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
 
 Namespace WizardViews

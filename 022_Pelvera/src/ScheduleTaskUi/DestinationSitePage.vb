@@ -12,7 +12,7 @@ Public Class DestinationSitePage
     Dim remoteSite As __n9571a7e38acef1757c493517.ConnectedSiteInfo
     Dim loadedSite As __n9571a7e38acef1757c493517.ConnectedSiteInfo
     Dim siteUrl As String
-    Dim targetList As __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
+    Dim targetList As __n9571a7e38acef1757c493517.SiteList
     Dim browseDialog As New PageDialogs.BrowseDialog
     Dim userName As String
     Dim listNameValue As String
@@ -48,7 +48,7 @@ Public Class DestinationSitePage
 #Region "Static Variables"
     Dim objectType As RemoteObjectType = Nothing
     Dim remoteObject As Object = Nothing
-    Dim selectedList As __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 = Nothing
+    Dim selectedList As __n9571a7e38acef1757c493517.SiteList = Nothing
     Dim libraryUrlBuffer As New System.Text.StringBuilder
     Dim isConnected As Boolean = False
     Dim metadataView As DataView = Nothing

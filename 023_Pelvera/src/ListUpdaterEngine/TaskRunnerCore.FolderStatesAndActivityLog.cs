@@ -284,13 +284,13 @@ namespace ListUpdaterEngine
         /// <param name="bExportSuccessful">bExportSuccessful</param>
         /// <param name="exportSource">exportSource</param>
         /// <returns></returns>
-        private string GetContentApprovalState(bool bExportSuccessful, __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 exportSource)
+        private string GetContentApprovalState(bool bExportSuccessful, __n9571a7e38acef1757c493517.SiteList exportSource)
         {
             // Returns "Approved" or "Rejected" when approval status import applies, an empty
             // string when it does not, and "Failed" if an exception occurs.
             string _sResult = string.Empty;
             bool _bExportSuccessful = false;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 _exportFile = null;
+            __n9571a7e38acef1757c493517.SiteList _exportFile = null;
             try
             {
                 _exportFile = exportSource;

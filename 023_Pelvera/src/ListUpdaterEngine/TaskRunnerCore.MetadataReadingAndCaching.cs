@@ -225,10 +225,10 @@ namespace ListUpdaterEngine
 
         private bool bav { get { return false; } }
 
-        private __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 wcqjtZ(string fileName, __n8831e52a606fea458d2c00e5.WebConnection connection, ref string errormessage)
+        private __n9571a7e38acef1757c493517.SiteList wcqjtZ(string fileName, __n8831e52a606fea458d2c00e5.WebConnection connection, ref string errormessage)
         {
             __n9571a7e38acef1757c493517.ConnectedSiteInfo reader = null;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 document = null;
+            __n9571a7e38acef1757c493517.SiteList document = null;
             string error = "";
             try
             {

@@ -882,7 +882,7 @@ namespace ListUpdaterEngine
 					// as a missing folder.
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
 					{            
-						__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list = targetResult as __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;	
+						__n9571a7e38acef1757c493517.SiteList list = targetResult as __n9571a7e38acef1757c493517.SiteList;	
 						folder = list.RootFolder();         
                         fi = folder.__na125081a0ea7a5c88b26f709();
 					}

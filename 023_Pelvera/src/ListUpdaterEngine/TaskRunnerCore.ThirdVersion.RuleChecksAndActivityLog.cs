@@ -995,7 +995,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Adds the library to the library settings if it is not available
         /// </summary>
-        private void lu(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 e)
+        private void lu(__n9571a7e38acef1757c493517.SiteList e)
         {
 
             Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow librowItem = null;
@@ -1046,7 +1046,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Adds the export library pair with its associated fields and external content types if it is not available.
         /// </summary>
-        private void FgEbh(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 e)
+        private void FgEbh(__n9571a7e38acef1757c493517.SiteList e)
         {
 
             Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow exLibRow = null;

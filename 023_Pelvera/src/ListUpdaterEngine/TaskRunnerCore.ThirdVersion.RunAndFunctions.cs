@@ -153,10 +153,10 @@ namespace ListUpdaterEngine
         /// it also sets the list's batch size and builds the list reader. Returns null on any
         /// failure, with the SOAP detail or message kept in ResultRemarks.
         /// </summary>
-        private __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.WebConnection processor, SharePointEnvironment environment)
+        private __n9571a7e38acef1757c493517.SiteList GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.WebConnection processor, SharePointEnvironment environment)
         {
             __n9571a7e38acef1757c493517.ConnectedSiteInfo site = null;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listObject = null;
+            __n9571a7e38acef1757c493517.SiteList listObject = null;
             string errorMessage = ""; 
             try
             {

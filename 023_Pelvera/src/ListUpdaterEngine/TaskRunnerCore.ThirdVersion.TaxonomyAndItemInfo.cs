@@ -466,7 +466,7 @@ namespace ListUpdaterEngine {
             approvalStatusError = "";
             hd = u.vr();
         }
-        private void ii(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 source) {
+        private void ii(__n9571a7e38acef1757c493517.SiteList source) {
             listTemplateId = string.Empty;
             listBaseType = string.Empty;
             try {

@@ -388,8 +388,8 @@ Namespace __ncc4788e0565f8959b622c539
         End Sub
 
         ''' <summary>The web's lists.</summary>
-        Public Function GetLists() As List(Of __n91f896a55e0fb7e0201555a4)
-            Return _web.GetLists().Select(Function(list) New __n91f896a55e0fb7e0201555a4(list)).ToList()
+        Public Function GetLists() As List(Of SiteList)
+            Return _web.GetLists().Select(Function(list) New SiteList(list)).ToList()
         End Function
 
         ''' <summary>The library that holds a URL of the web, or Nothing.</summary>
@@ -401,7 +401,7 @@ Namespace __ncc4788e0565f8959b622c539
     End Class
 
     ''' <summary>A list of the web.</summary>
-    Public Class __n91f896a55e0fb7e0201555a4
+    Public Class SiteList
         Private ReadOnly _list As __n9571a7e38acef1757c493517.SharedItem
 
         Public Sub New(ByVal list As __n9571a7e38acef1757c493517.SharedItem)

@@ -1027,7 +1027,7 @@ Public Class FileBrowserForm
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
             shareDirectory.xvePU()
-            For Each site As __ncc4788e0565f8959b622c539.__n91f896a55e0fb7e0201555a4 In shareDirectory.GetLists
+            For Each site As __ncc4788e0565f8959b622c539.SiteList In shareDirectory.GetLists
                 Try
                     If site.__n44743630dc4ac83e8f128480 = 1 AndAlso Not site.IsHidden Then
 

@@ -34,7 +34,7 @@ namespace Pelvera.SPListX.Exporting
             string folderPath = exportPath;
             string listUrl = sourceUrl;
             string itemUrl = sourceUrl;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 itemMetadata = null;
+            __n9571a7e38acef1757c493517.SiteList itemMetadata = null;
             bool isItemMetadata = false;
             bool includeFiles = true;
             bool includeItem = true;
@@ -69,9 +69,9 @@ namespace Pelvera.SPListX.Exporting
                         qh(location, ref includeItem, ref includeFiles);
 
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(source.GetType()))
+                    else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(source.GetType()))
                     {
-                        itemMetadata = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)source;
+                        itemMetadata = (__n9571a7e38acef1757c493517.SiteList)source;
                         location = itemMetadata.RootFolder();
                         createdDate = System.DateTime.Now;
                         modifiedDate = System.DateTime.Now;

@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Creates the export columns only when a target exists and is enabled. Which physical-file
 		/// columns are added depends on the item's type value being 1 or not.
 		/// </summary>
-		private void CreateExportColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 item)
+		private void CreateExportColumns(__n9571a7e38acef1757c493517.SiteList item)
 		{
 			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
 			{
@@ -898,7 +898,7 @@ namespace Pelvera.SPListX.Exporting
 		/// from the file properties found by mapped name. Otherwise the value is null. Each column
 		/// is stored back in the table because the column type is copied by value.
 		/// </summary>
-		private void FillMetadataColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 item, bool appendToExportFile, Hashtable itemProp,
+		private void FillMetadataColumns(__n9571a7e38acef1757c493517.SiteList item, bool appendToExportFile, Hashtable itemProp,
 			Hashtable fileProperties)
 		{
 			object value = null;

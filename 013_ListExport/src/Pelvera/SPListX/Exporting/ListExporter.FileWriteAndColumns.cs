@@ -421,7 +421,7 @@ namespace Pelvera.SPListX.Exporting
         /// extra path and name columns. Permission columns are added only when permissions are
         /// exported and ppyWz allows it.
         /// </summary>
-        void CreateMetadataColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo)
+        void CreateMetadataColumns(__n9571a7e38acef1757c493517.SiteList listInfo)
         {
             if ((MetadataFileWriter != null) && (MetadataFileWriter.vf8GbZ == true))
             {
@@ -585,7 +585,7 @@ namespace Pelvera.SPListX.Exporting
         /// comes from itemValues; otherwise it comes from propertyValues. Date-typed values are
         /// normalised with the list's culture.
         /// </summary>
-        void PopulateFieldValues(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo, bool useItemValues, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues)
+        void PopulateFieldValues(__n9571a7e38acef1757c493517.SiteList listInfo, bool useItemValues, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues)
         {
             object rawValue = null;
             string fieldKey = string.Empty;
@@ -724,7 +724,7 @@ namespace Pelvera.SPListX.Exporting
         /// Writes one row of the export sheet: permissions, paths, name, file reference, then every
         /// field value in column order. On success it sets status 1 and increments fb.
         /// </summary>
-        void WriteMetadataRow(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues, string itemPath, string physicalPath, System.Guid listId, bool useItemValues)
+        void WriteMetadataRow(__n9571a7e38acef1757c493517.SiteList listInfo, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues, string itemPath, string physicalPath, System.Guid listId, bool useItemValues)
         {
             // The sheet writer is created on first use, so CreateMetadataColumns has to run before
             // a row is written.

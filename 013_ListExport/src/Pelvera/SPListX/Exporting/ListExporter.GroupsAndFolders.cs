@@ -218,7 +218,7 @@ namespace Pelvera.SPListX.Exporting
             string targetPath = destinationPath;
             string sourceUrl = folderUrl;
             string folderTitle = folderUrl;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 sourceList = null;
+            __n9571a7e38acef1757c493517.SiteList sourceList = null;
             bool isList = false;
             bool hasSubFolders = true;
             bool hasItems = true;
@@ -248,9 +248,9 @@ namespace Pelvera.SPListX.Exporting
                         createSubFolder = createSubFolder && (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                         GetChildCounts(folder, ref hasItems, ref hasSubFolders);
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(source.GetType()))
+                    else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(source.GetType()))
                     {
-                        sourceList = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)source;
+                        sourceList = (__n9571a7e38acef1757c493517.SiteList)source;
                         folder = sourceList.__n146b601a6eddf6b8feebfbba();
                         createdDate = DateTime.Now;
                         modifiedDate = DateTime.Now;

@@ -20,7 +20,7 @@ namespace Pelvera.SPListX.Exporting
 {
 	public class ListExporter : u, C0mct, IMetadataTracker
 	{
-		private void InitializeColumns(__n91f896a55e0fb7e0201555a4 context)
+		private void InitializeColumns(SiteList context)
 		{
 			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
 			{
@@ -121,7 +121,7 @@ namespace Pelvera.SPListX.Exporting
 				values = null;
 			}
 		}
-		private void GetDates(Hashtable values, __n91f896a55e0fb7e0201555a4 context, ref string firstDate, ref string secondDate)
+		private void GetDates(Hashtable values, SiteList context, ref string firstDate, ref string secondDate)
 		{
 			try
 			{
@@ -280,7 +280,7 @@ namespace Pelvera.SPListX.Exporting
 				listItem = null;
 			}
 		}
-		private void FillColumnValues(__n91f896a55e0fb7e0201555a4 context, bool useFieldValues, Hashtable fieldValues, Hashtable properties)
+		private void FillColumnValues(SiteList context, bool useFieldValues, Hashtable fieldValues, Hashtable properties)
 		{
 			object obj = null;
 			string text = string.Empty;
@@ -627,7 +627,7 @@ namespace Pelvera.SPListX.Exporting
 				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.avx(), ex4.Message);
 			}
 		}
-		private double WriteItem(__n91f896a55e0fb7e0201555a4 context, Hashtable fieldValues, Hashtable properties, string fileUrl, string filePath, Guid guid, bool useFieldValues, __n9d3725be7786878e408922eb item)
+		private double WriteItem(SiteList context, Hashtable fieldValues, Hashtable properties, string fileUrl, string filePath, Guid guid, bool useFieldValues, __n9d3725be7786878e408922eb item)
 		{
 			double result = 0.0;
 			StringBuilder stringBuilder = new StringBuilder();

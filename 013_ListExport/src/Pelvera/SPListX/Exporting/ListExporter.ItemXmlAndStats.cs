@@ -11,7 +11,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Method to write the XML file in XML mode
         /// </summary>
-        private void WriteItemXml(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 provider, System.Collections.Hashtable htItemValues, string itemURL, string sFileName, Guid lItemId, System.Collections.Generic.Dictionary<string, string> customValues)
+        private void WriteItemXml(__n9571a7e38acef1757c493517.SiteList provider, System.Collections.Hashtable htItemValues, string itemURL, string sFileName, Guid lItemId, System.Collections.Generic.Dictionary<string, string> customValues)
         {
             // The writer is created lazily on first use for this item.
             if (MetadataFileWriter == null)

@@ -393,7 +393,7 @@ namespace Pelvera.SPListX.Exporting
         /// Adds the column information to the dataset
         /// </summary>
         /// <param name="listViewFormatted">The list view formatted.</param>
-        private void AddListColumnInformation(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listViewFormatted)
+        private void AddListColumnInformation(__n9571a7e38acef1757c493517.SiteList listViewFormatted)
         {
             // A list is fully described only the first time it is seen. Later calls only refresh
             // the parent row's values.

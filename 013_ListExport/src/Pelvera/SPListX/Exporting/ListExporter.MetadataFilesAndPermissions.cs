@@ -83,7 +83,7 @@ namespace Pelvera.SPListX.Exporting
         /// rebuilt on every path as a map from each column key to its wrapper. The first column
         /// with a given key wins, and later duplicates are skipped.
         /// </summary>
-        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, System.Guid viewId, string path)
+        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.SiteList list, System.Guid viewId, string path)
         {
             string metadataFilePath = "";
             List<MetadataColumn> metadataColumns = new List<MetadataColumn>();
@@ -491,7 +491,7 @@ namespace Pelvera.SPListX.Exporting
         /// Overload used for per-file or per-list metadata. Unlike the view overload, this one can
         /// resume a file that is already known, using the stored name, writer mode and row counter.
         /// </summary>
-        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, string fileName)
+        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.SiteList list, string fileName)
         {
             var metadataFilePath = "";
             if (hw.Metadata.CreateMetadataFile)
@@ -772,7 +772,7 @@ namespace Pelvera.SPListX.Exporting
         /// E9JvAZ columns are cleared after each row so their values do not carry over into the
         /// next data row. Errors are logged and never rethrown.
         /// </summary>
-        private void op(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        private void op(__n9571a7e38acef1757c493517.SiteList list)
         {
             try
             {
@@ -926,7 +926,7 @@ namespace Pelvera.SPListX.Exporting
         /// column set. reset also runs re first. columnSet is passed by ref so that the caller's
         /// field is replaced.
         /// </summary>
-        private void CwoPMZ(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, ref eVnf1Z columnSet, bool reset)
+        private void CwoPMZ(__n9571a7e38acef1757c493517.SiteList list, ref eVnf1Z columnSet, bool reset)
         {
             if (reset)
             {

@@ -189,7 +189,7 @@ namespace Pelvera.SPListX.Exporting
             /// <param name="parentENodePath"> The parentENode path.</param>
             public void Prepare(
                 ListExporter runnerCore,
-                __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 sourceList,
+                __n9571a7e38acef1757c493517.SiteList sourceList,
                 __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view,
                 string destinationUrl, string parentENodePath
             )

@@ -690,7 +690,7 @@ namespace Pelvera.SPListX.Exporting
         /// alternate. Lists have no created or modified times, so the current time and a size of 1
         /// are used.
         /// </summary>
-        public bool nv(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        public bool nv(__n9571a7e38acef1757c493517.SiteList list)
         {
             bool export = false;
             ny(list);
@@ -991,7 +991,7 @@ namespace Pelvera.SPListX.Exporting
         /// Fills the list-level fields used by nr. The item and version fields are cleared because
         /// a list has none.
         /// </summary>
-        private void ny(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        private void ny(__n9571a7e38acef1757c493517.SiteList list)
         {
             listTemplateId = string.Empty;
             listBaseType = string.Empty;

@@ -32,7 +32,7 @@ namespace Pelvera.SPListX.Exporting
             string saveDirectory = exportDirectory;
             string listRootFolderPath = folderUrl;
             string tempList = folderUrl;
-            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 previousVersionInfo = null;
+            __n9571a7e38acef1757c493517.SiteList previousVersionInfo = null;
             bool isViewItemsExport = false;
             bool checkFolderPermissions = true;
             bool itemsHavePermissions = true;
@@ -66,9 +66,9 @@ namespace Pelvera.SPListX.Exporting
                         createItemFolder = createItemFolder && (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                         ly(listItem, ref checkFolderPermissions, ref itemsHavePermissions);
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(obj.GetType()))
+                    else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(obj.GetType()))
                     {
-                        previousVersionInfo = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)obj;
+                        previousVersionInfo = (__n9571a7e38acef1757c493517.SiteList)obj;
                         listItem = previousVersionInfo.__n146b601a6eddf6b8feebfbba();
                         // Versions carry no dates of their own here, so any retained created or
                         // modified date becomes the current time.
@@ -272,7 +272,7 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (isFileExceptionOccurred)
                                             {
-                                                if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(obj.GetType()))
+                                                if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(obj.GetType()))
                                                 {
                                                     dt = be.atx();
                                                 }

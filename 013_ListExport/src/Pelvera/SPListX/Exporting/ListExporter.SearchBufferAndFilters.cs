@@ -887,7 +887,7 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (remoteObjectType == RemoteObjectType.RecycleBin)
                                             {
-                                                currentList = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
+                                                currentList = (__n9571a7e38acef1757c493517.SiteList)remoteObject;
                                                 ppyWz = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)

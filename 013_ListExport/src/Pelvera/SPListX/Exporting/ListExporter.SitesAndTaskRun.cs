@@ -52,7 +52,7 @@ namespace Pelvera.SPListX.Exporting
                 if (webs.Count > 0)
                 {
                     ia = exportPath;
-                    foreach (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo in webs)
+                    foreach (__n9571a7e38acef1757c493517.SiteList listInfo in webs)
                     {
                         try
                         {
@@ -164,7 +164,7 @@ namespace Pelvera.SPListX.Exporting
                         // Establish Web for Processing
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
+                        __n9571a7e38acef1757c493517.SiteList web = (__n9571a7e38acef1757c493517.SiteList)remoteObject;
                         ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         kv = bg.ψ();
                         lg = true;
@@ -441,7 +441,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
+                        __n9571a7e38acef1757c493517.SiteList web = (__n9571a7e38acef1757c493517.SiteList)remoteObject;
                         ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         if (nv(currentList))
                         {

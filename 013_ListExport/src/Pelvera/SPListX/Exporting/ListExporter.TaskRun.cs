@@ -106,7 +106,7 @@ namespace Pelvera.SPListX.Exporting
                         azr = 1;
                         azs = 0;
 
-                        var eListManager = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)requestObject;
+                        var eListManager = (__n9571a7e38acef1757c493517.SiteList)requestObject;
                         ObjectUrl = eListManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
         /// When metadata output is enabled, it then opens the metadata writer MetadataFileWriter and records
         /// the file in en and metadataFileNames.
         /// </summary>
-        private void LogMetadata(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 eListManager, System.Guid ViewId)
+        private void LogMetadata(__n9571a7e38acef1757c493517.SiteList eListManager, System.Guid ViewId)
         {
             ai viewScope = new ai();
             viewScope.parentExporter = this;

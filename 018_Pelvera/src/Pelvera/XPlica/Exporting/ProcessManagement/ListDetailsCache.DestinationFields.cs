@@ -10,7 +10,7 @@ using DocumentFormat.OpenXml.Vml.Office;
 using Microsoft.SharePoint.Client;
 using Pelvera.XPlica.Exporting.Model;
 using IContentTypeField = __n9571a7e38acef1757c493517.RemoteListField;
-using ISourceList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using ISourceList = __n9571a7e38acef1757c493517.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

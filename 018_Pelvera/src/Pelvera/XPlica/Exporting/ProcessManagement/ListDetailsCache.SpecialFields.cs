@@ -12,7 +12,7 @@ using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.WorkflowServices;
 using Pelvera.SharePoint.Remoting;
 using Version = Pelvera.SharePoint.Remoting.SPVersion;
-using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using List = __n9571a7e38acef1757c493517.SiteList;
 using View = Pelvera.XPlica.Exporting.ProcessManagement.ListDetailsCache.FilePathInformation;
 using Field = __n9571a7e38acef1757c493517.RemoteListField;
 

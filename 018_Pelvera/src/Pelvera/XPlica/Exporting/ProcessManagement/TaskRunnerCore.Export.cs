@@ -21,7 +21,7 @@ using Pelvera.SharePoint.Remoting.SharePoint;
 using DocumentFormat.OpenXml.CustomProperties;
 
 using RemotingConstants = Pelvera.SharePoint.Remoting.RemotingConstants;
-using ExtendedList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using ExtendedList = __n9571a7e38acef1757c493517.SiteList;
 using ExtendedColumn = __n9571a7e38acef1757c493517.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

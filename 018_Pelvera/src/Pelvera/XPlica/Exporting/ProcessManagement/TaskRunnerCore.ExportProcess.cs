@@ -20,7 +20,7 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
 using Folder = Pelvera.SharePoint.Remoting.SPFolder;
 using Web = Pelvera.SharePoint.Remoting.SPWeb;
-using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using List = __n9571a7e38acef1757c493517.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

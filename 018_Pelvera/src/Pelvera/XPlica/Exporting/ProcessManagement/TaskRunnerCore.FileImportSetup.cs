@@ -12,7 +12,7 @@ using Pelvera.XPlica.Exporting.Controls;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Field = Pelvera.SharePoint.Remoting.SPField;
-using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using List = __n9571a7e38acef1757c493517.SiteList;
 using Usage = Pelvera.Windows.Application.Usage;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

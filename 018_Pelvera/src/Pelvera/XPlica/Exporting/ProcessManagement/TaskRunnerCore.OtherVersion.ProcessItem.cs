@@ -268,9 +268,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// ignoring case. When nothing matches, sTargetList keeps its earlier value and that value
         /// is returned, which may be a list from a previous call or null.
         /// </summary>
-        r61hVZ.__n91f896a55e0fb7e0201555a4 FindTargetList(r61hVZ.__na657a6fa8c5435c9bef2a193 s_current_this_list_item, r61hVZ.__n91f896a55e0fb7e0201555a4 s_selected_list_item) {
+        r61hVZ.SiteList FindTargetList(r61hVZ.__na657a6fa8c5435c9bef2a193 s_current_this_list_item, r61hVZ.SiteList s_selected_list_item) {
             try {
-                foreach (r61hVZ.__n91f896a55e0fb7e0201555a4 item in sTargetWeb.GetLists()) {
+                foreach (r61hVZ.SiteList item in sTargetWeb.GetLists()) {
                     if (string.Equals(s_selected_list_item.BYp5WZ(), item.BYp5WZ(), StringComparison.InvariantCultureIgnoreCase)) {
                         sTargetList = item;
                         break;

@@ -59,7 +59,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <param name="managedProperties">List of managed property columns to be fetched from EaList.</param>
         /// <param name="bucket">Name of the bucket</param>
         /// <param name="queryFilter">Search query filter configured for updating profile.</param>
-        public ListExecutionContext(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 eaListDestination, TaskSettings settings, List<DataColumn> columns, List<string> lookupColumns, List<string> managedProperties, string bucket, string queryFilter)
+        public ListExecutionContext(__n9571a7e38acef1757c493517.SiteList eaListDestination, TaskSettings settings, List<DataColumn> columns, List<string> lookupColumns, List<string> managedProperties, string bucket, string queryFilter)
         {
             // Both start empty so that BucketName and SearchQueryFilter read as empty, not null,
             // if an exception is thrown before the arguments are stored.
@@ -741,7 +741,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the EaListRESTApis object.
         /// </summary>
-        public __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 RestApis
+        public __n9571a7e38acef1757c493517.SiteList RestApis
         {
             get
             {
@@ -755,7 +755,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the EaListDestination object.
         /// </summary>
-        public __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 Destination
+        public __n9571a7e38acef1757c493517.SiteList Destination
         {
             get
             {
