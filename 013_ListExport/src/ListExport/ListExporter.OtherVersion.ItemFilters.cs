@@ -905,7 +905,7 @@ namespace ListExport
 
                     if (searchType == SearchServiceType.Query)
                     {
-                        queryBuilder.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n03907e2e682faa1a98fe681b(rules,
+                        queryBuilder.Append(DestinationTrees.UFHjgZ.__n03907e2e682faa1a98fe681b(rules,
                        ruleItems, scopeItems, ref responseText, ExportSettings.SearchRuleSettings.PropertyCollection));
                     }
                     else if (searchType == SearchServiceType.Search)
@@ -914,14 +914,14 @@ namespace ListExport
                     }
                     else if (searchType == SearchServiceType.Keyword)
                     {
-                        queryBuilder.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.JGBmp(rules,
+                        queryBuilder.Append(DestinationTrees.UFHjgZ.JGBmp(rules,
                         ruleItems, scopeItems, ref responseText, ref sortExpression, ExportSettings.SearchRuleSettings.PropertyCollection));
                     }
                 }
                 else
                 {
                     rules.WebUrl = siteUrl;
-                    queryBuilder.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n618e39e3415f0a516f85d333(rules,
+                    queryBuilder.Append(DestinationTrees.UFHjgZ.__n618e39e3415f0a516f85d333(rules,
                         ruleItems, scopeItems, ref responseText, ref sortExpression, ExportSettings.SearchRuleSettings.PropertyCollection));
                 }
             }

@@ -12,7 +12,7 @@
 ' - ReportData.ReportTableReader: a list of a site read into a table (one column per field);
 ' - SourceModels.WizardContext(name, address): the permission dialog's target list (the name shown, the list's address
 '   <web URL>/<list name>); its items (a task context's items to import, FileBrowserForm's grid) and its task's site;
-' - FileBrowserForm's remote tree (__n4048d5bc801d08858d6bc65e.RemoteTreeView, the destination tree of ImportForm,
+' - FileBrowserForm's remote tree (DestinationTrees.RemoteTreeView, the destination tree of ImportForm,
 '   DestinationTreeControl, over the dialog's connection) and its site (DatabaseConnection – Partial, DatabaseSettingsPage's
 '   connection – of a connected web: its libraries, a library by URL), SourceModels.__nfeef056d8539f510519c45c4 (the
 '   form's marker contract: the form implements no member of it).
@@ -461,7 +461,7 @@ Namespace __ncc4788e0565f8959b622c539
 
 End Namespace
 
-Namespace __n4048d5bc801d08858d6bc65e
+Namespace DestinationTrees
 
     ''' <summary>FileBrowserForm's destination tree: ImportForm's (032's SPTreeView), connected through the form's
     ''' ClientConnection.</summary>

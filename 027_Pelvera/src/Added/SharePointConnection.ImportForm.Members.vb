@@ -119,7 +119,7 @@ Namespace __n9571a7e38acef1757c493517
 
 End Namespace
 
-Namespace __n4048d5bc801d08858d6bc65e
+Namespace DestinationTrees
 
     ''' <summary>
     ''' The destination tree of ImportForm: 032's SPTreeView under the other version's hashed names. The setters its

@@ -71,7 +71,7 @@ Partial Class FileBrowserForm
         Me.ModifiedColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.SizeColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.PermissionButtonColumn = New System.Windows.Forms.DataGridViewButtonColumn()
-        Me.RemoteTree = New __n4048d5bc801d08858d6bc65e.RemoteTreeView()
+        Me.RemoteTree = New DestinationTrees.RemoteTreeView()
         Me.MainPanel = New System.Windows.Forms.Panel()
         Me.LegacySortKeyColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.LegacyNameColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -713,7 +713,7 @@ Partial Class FileBrowserForm
     Friend WithEvents LocationPanel As System.Windows.Forms.Panel
     Friend WithEvents LocationTextBox As System.Windows.Forms.TextBox
     Friend WithEvents LocationLabel As System.Windows.Forms.Label
-    Friend WithEvents RemoteTree As __n4048d5bc801d08858d6bc65e.RemoteTreeView
+    Friend WithEvents RemoteTree As DestinationTrees.RemoteTreeView
     Friend WithEvents CountLabel As System.Windows.Forms.Label
     Friend WithEvents SelectAllCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents LegacySortKeyColumn As System.Windows.Forms.DataGridViewTextBoxColumn

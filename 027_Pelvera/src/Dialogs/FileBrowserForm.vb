@@ -300,7 +300,7 @@ Public Class FileBrowserForm
     Private Sub RemoteTree_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles RemoteTree.AfterExpand
     End Sub
     Private Sub RemoteTree_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles RemoteTree.AfterSelect
-        NameTextBox.Text = CType(e.Node, __n4048d5bc801d08858d6bc65e.RemoteTreeNode).__na125081a0ea7a5c88b26f709
+        NameTextBox.Text = CType(e.Node, DestinationTrees.RemoteTreeNode).__na125081a0ea7a5c88b26f709
     End Sub
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
         RunTask(Nothing, Strings2.czg)
@@ -420,9 +420,9 @@ Public Class FileBrowserForm
         End Try
     End Sub
     Private Sub GoButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GoButton.Click
-        Dim remoteNode As __n4048d5bc801d08858d6bc65e.RemoteTreeNode = Nothing
+        Dim remoteNode As DestinationTrees.RemoteTreeNode = Nothing
         If RemoteTree.SelectedNode IsNot Nothing Then
-            remoteNode = CType(RemoteTree.SelectedNode, __n4048d5bc801d08858d6bc65e.RemoteTreeNode)
+            remoteNode = CType(RemoteTree.SelectedNode, DestinationTrees.RemoteTreeNode)
         End If
 
         ' Roots, domain nodes and server nodes all carry an empty Tag. A focused tree selection
@@ -1005,12 +1005,12 @@ Public Class FileBrowserForm
         End Try
     End Sub
 
-    Private Sub ExpandRemoteRoot(ByVal treeView As __n4048d5bc801d08858d6bc65e.RemoteTreeView)
+    Private Sub ExpandRemoteRoot(ByVal treeView As DestinationTrees.RemoteTreeView)
         If treeView IsNot Nothing Then
-            Dim rootNode As __n4048d5bc801d08858d6bc65e.RemoteTreeNode = Nothing
+            Dim rootNode As DestinationTrees.RemoteTreeNode = Nothing
             Try
                 ' An empty tree makes Item(0) throw; that is logged and nothing expands.
-                rootNode = CType(treeView.Nodes.Item(0), __n4048d5bc801d08858d6bc65e.RemoteTreeNode)
+                rootNode = CType(treeView.Nodes.Item(0), DestinationTrees.RemoteTreeNode)
                 If rootNode IsNot Nothing Then rootNode.Expand()
             Catch ex As Exception
                 LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
@@ -1279,7 +1279,7 @@ Public Class FileBrowserForm
                 url = HttpUtility.UrlDecode(url)
                 Dim selectedUrl As String = String.Empty
                 If RemoteTree.SelectedNode IsNot Nothing Then _
-                    selectedUrl = CType(RemoteTree.SelectedNode, __n4048d5bc801d08858d6bc65e.RemoteTreeNode).__na125081a0ea7a5c88b26f709
+                    selectedUrl = CType(RemoteTree.SelectedNode, DestinationTrees.RemoteTreeNode).__na125081a0ea7a5c88b26f709
                 ' A url equal to the selected remote node's value is accepted without a lookup.
                 If String.Compare(url, selectedUrl, True, CultureInfo.InvariantCulture) = 0 Then
                     Return True

@@ -68,7 +68,7 @@ Partial Class ImportForm
         Me.CreateRootFolder = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.FolderTraversalDataGridViewColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Traversal = New System.Windows.Forms.DataGridViewButtonColumn()
-        Me.DestinationTreeView = New __n4048d5bc801d08858d6bc65e.DestinationTreeControl()
+        Me.DestinationTreeView = New DestinationTrees.DestinationTreeControl()
         Me.BackGroundPanel = New System.Windows.Forms.Panel()
         Me.DataGridViewTextBoxColumn1 = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.DataGridViewTextBoxColumn2 = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -696,7 +696,7 @@ Partial Class ImportForm
     Friend WithEvents SourceTitlePanel As System.Windows.Forms.Panel
     Friend WithEvents SourcePathTextBox As System.Windows.Forms.TextBox
     Friend WithEvents SourceTitleLabel As System.Windows.Forms.Label
-    Friend WithEvents DestinationTreeView As __n4048d5bc801d08858d6bc65e.DestinationTreeControl
+    Friend WithEvents DestinationTreeView As DestinationTrees.DestinationTreeControl
     Friend WithEvents SourceListItemCountLabel As System.Windows.Forms.Label
     Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn

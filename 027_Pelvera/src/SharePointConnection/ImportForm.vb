@@ -197,7 +197,7 @@ Public Class ImportForm
     Private Sub DestinationTreeView_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles DestinationTreeView.AfterSelect
         ' Add_Button_Click compares the URL box with this value to tell whether the user has typed
         ' a different URL.
-        DestinationURLTextBox.Text = DirectCast(e.Node, __n4048d5bc801d08858d6bc65e.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
+        DestinationURLTextBox.Text = DirectCast(e.Node, DestinationTrees.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
     End Sub
 
     ''' <summary>
@@ -346,10 +346,10 @@ Public Class ImportForm
     ''' </summary>
     Private Sub Add_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Add_Button.Click
 
-        Dim destinationNode As __n4048d5bc801d08858d6bc65e.DestinationTreeNode = Nothing
+        Dim destinationNode As DestinationTrees.DestinationTreeNode = Nothing
 
         If DestinationTreeView.SelectedNode IsNot Nothing Then
-            destinationNode = DirectCast(DestinationTreeView.SelectedNode, __n4048d5bc801d08858d6bc65e.DestinationTreeNode)
+            destinationNode = DirectCast(DestinationTreeView.SelectedNode, DestinationTrees.DestinationTreeNode)
         End If
         ' With the tree focused, nodes whose Tag is "" cannot be added. That covers the three
         ' top-level nodes, domains and servers, none of which carry a path.
@@ -976,14 +976,14 @@ Public Class ImportForm
     ''' <summary>
     ''' Expand the top node
     ''' </summary>
-    Private Sub Expand_Top_Node(ByVal SPtree As __n4048d5bc801d08858d6bc65e.DestinationTreeControl)
+    Private Sub Expand_Top_Node(ByVal SPtree As DestinationTrees.DestinationTreeControl)
 
         If SPtree Is Nothing = False Then
-            Dim top_node As __n4048d5bc801d08858d6bc65e.DestinationTreeNode = Nothing
+            Dim top_node As DestinationTrees.DestinationTreeNode = Nothing
             Try
                 ' Nodes(0) throws on an empty tree; the catch only logs it, so nothing gets
                 ' expanded.
-                top_node = DirectCast(SPtree.Nodes(0), __n4048d5bc801d08858d6bc65e.DestinationTreeNode)
+                top_node = DirectCast(SPtree.Nodes(0), DestinationTrees.DestinationTreeNode)
                 If Not top_node Is Nothing Then
                     top_node.Expand()
                 End If
@@ -1292,7 +1292,7 @@ Public Class ImportForm
                 strsourcepath = System.Web.HttpUtility.UrlDecode(strsourcepath)
                 existingPath = String.Empty
                 If DestinationTreeView.SelectedNode IsNot Nothing Then
-                    existingPath = DirectCast(DestinationTreeView.SelectedNode, __n4048d5bc801d08858d6bc65e.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
+                    existingPath = DirectCast(DestinationTreeView.SelectedNode, DestinationTrees.DestinationTreeNode).__na125081a0ea7a5c88b26f709()
                 End If
 
                 If String.Compare(strsourcepath, existingPath, True, CultureInfo.InvariantCulture) = 0 Then

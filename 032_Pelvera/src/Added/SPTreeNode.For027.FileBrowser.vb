@@ -5,7 +5,7 @@
 ' that node type too.
 Imports Pelvera.SharePoint.Remoting.UI
 
-Namespace __n4048d5bc801d08858d6bc65e
+Namespace DestinationTrees
 
     Public Interface RemoteTreeNode
         Inherits DestinationTreeNode
@@ -43,11 +43,11 @@ End Namespace
 Namespace Pelvera.SharePoint.Remoting.UI
 
     Partial Public Class SPTreeNode
-        Implements __n4048d5bc801d08858d6bc65e.RemoteTreeNode
+        Implements DestinationTrees.RemoteTreeNode
 
-        Private ReadOnly Property RemoteNodeType As Integer Implements __n4048d5bc801d08858d6bc65e.RemoteTreeNode.__nf709115adf08c2bcdd76ebee
+        Private ReadOnly Property RemoteNodeType As Integer Implements DestinationTrees.RemoteTreeNode.__nf709115adf08c2bcdd76ebee
             Get
-                Return __n4048d5bc801d08858d6bc65e.RemoteTreeNodeTypes.ToNumber(Type)
+                Return DestinationTrees.RemoteTreeNodeTypes.ToNumber(Type)
             End Get
         End Property
     End Class

@@ -1,7 +1,7 @@
 ' 027's items dialog (SharePointConnection.ImportForm) casts the nodes of its destination tree (032's SPTreeView) to the
 ' other version's hashed node type and reads them under its hashed names: the node's kind (Type) and its address
 ' (AbsoluteUrl, as 015's Path). SPTreeNode is that node type.
-Namespace __n4048d5bc801d08858d6bc65e
+Namespace DestinationTrees
 
     Public Interface DestinationTreeNode
         ReadOnly Property __nf709115adf08c2bcdd76ebee As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType
@@ -14,19 +14,19 @@ End Namespace
 Namespace Pelvera.SharePoint.Remoting.UI
 
     Partial Public Class SPTreeNode
-        Implements __n4048d5bc801d08858d6bc65e.DestinationTreeNode
+        Implements DestinationTrees.DestinationTreeNode
 
-        Private ReadOnly Property DestinationNodeType As SPTreeNodeType Implements __n4048d5bc801d08858d6bc65e.DestinationTreeNode.__nf709115adf08c2bcdd76ebee
+        Private ReadOnly Property DestinationNodeType As SPTreeNodeType Implements DestinationTrees.DestinationTreeNode.__nf709115adf08c2bcdd76ebee
             Get
                 Return Type
             End Get
         End Property
 
-        Private Function DestinationNodeUrl() As String Implements __n4048d5bc801d08858d6bc65e.DestinationTreeNode.__na125081a0ea7a5c88b26f709
+        Private Function DestinationNodeUrl() As String Implements DestinationTrees.DestinationTreeNode.__na125081a0ea7a5c88b26f709
             Return AbsoluteUrl
         End Function
 
-        Private Sub ExpandDestinationNode() Implements __n4048d5bc801d08858d6bc65e.DestinationTreeNode.Expand
+        Private Sub ExpandDestinationNode() Implements DestinationTrees.DestinationTreeNode.Expand
             MyBase.Expand()
         End Sub
 

@@ -484,7 +484,7 @@ namespace Pelvera.SPListX.Exporting
                     rule.WebUrl = jw.__n35486bd99d56c30be7b46863();
                     if (serviceType == SearchServiceType.FAST)
                     {
-                        this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n03907e2e682faa1a98fe681b(
+                        this.ib.Append(DestinationTrees.UFHjgZ.__n03907e2e682faa1a98fe681b(
                             rule, this.js,
                             this.scopeDisplayGroups, ref this.searchErrorMessage, hw.SearchRuleSettings.PropertyCollection));
                     }
@@ -494,7 +494,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (serviceType == SearchServiceType.None)
                     {
-                        this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.JGBmp(
+                        this.ib.Append(DestinationTrees.UFHjgZ.JGBmp(
                             rule, this.js,
                             this.scopeDisplayGroups, ref this.searchErrorMessage, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                     }
@@ -502,7 +502,7 @@ namespace Pelvera.SPListX.Exporting
                 else
                 {
                     rule.WebUrl = webUrl;
-                    this.ib.Append(__n4048d5bc801d08858d6bc65e.UFHjgZ.__n618e39e3415f0a516f85d333(
+                    this.ib.Append(DestinationTrees.UFHjgZ.__n618e39e3415f0a516f85d333(
                         rule, this.js,
                         this.scopeDisplayGroups, ref this.searchErrorMessage, ref this.jx, hw.SearchRuleSettings.PropertyCollection));
                 }
