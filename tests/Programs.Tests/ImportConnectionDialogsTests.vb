@@ -70,7 +70,7 @@ Public Class ImportConnectionDialogsTests
     Private Sub RunBehindConnection(ByVal form As Form, ByVal runnerName As String, ByVal processName As String)
         Dim runner As WizardViews.BackgroundTask = CType(form.GetType().GetProperty(runnerName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), WizardViews.BackgroundTask)
         Dim context As New ConnectionTypes.SiteContext(SiteUrl, _credentials)
-        runner.__n8ac99317c1eaf9a81127e756(form, processName, New Object() {context})
+        runner.RunProcess(form, processName, New Object() {context})
     End Sub
 
     ''' <summary>032's connection once its request-parity check has let it through: its plain constructor, the

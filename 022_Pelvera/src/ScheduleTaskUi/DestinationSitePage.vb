@@ -436,7 +436,7 @@ Public Class DestinationSitePage
         ' Handles clause. Setting the field to Nothing afterwards detaches it again.
         taskRunner = New WizardViews.BackgroundTaskRunner(False)
         Me.Refresh()
-        taskRunner.__n8ac99317c1eaf9a81127e756(Me, str, selAllListLib)
+        taskRunner.RunProcess(Me, str, selAllListLib)
         taskRunner = Nothing
     End Sub
 

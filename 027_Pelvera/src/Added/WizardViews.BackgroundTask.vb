@@ -60,7 +60,7 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>Shows the progress window and runs the named process.</summary>
-        Public Sub __n8ac99317c1eaf9a81127e756(ByVal parent As Object, ByVal processName As String, ByVal processStartInfo As Object)
+        Public Sub RunProcess(ByVal parent As Object, ByVal processName As String, ByVal processStartInfo As Object)
             StartProcess(parent, processName, processStartInfo)
         End Sub
 

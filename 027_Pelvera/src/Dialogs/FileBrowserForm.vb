@@ -1390,7 +1390,7 @@ Public Class FileBrowserForm
         taskRunner = New WizardViews.BackgroundTask(True, CType(1, Pelvera.Windows.Application.UI.ProcessStartThreadUsage))
         Refresh()
         ' Refresh first, so the form repaints before the task starts.
-        taskRunner.__n8ac99317c1eaf9a81127e756(Me, taskName, node)
+        taskRunner.RunProcess(Me, taskName, node)
     End Sub
 
     Private Sub SelectNode(ByVal node As System.Windows.Forms.TreeNode)

@@ -306,9 +306,9 @@ Public Class PermissionsForm
                                         ' dnc case (site permissions) or dnd case (extra
                                         ' principals). If neither flag is set, the context is read
                                         ' but not used.
-                                        _TaskListAssignObj.__n8ac99317c1eaf9a81127e756(Me, Strings2.dnc(), New Object() {listContext})
+                                        _TaskListAssignObj.RunProcess(Me, Strings2.dnc(), New Object() {listContext})
                                     ElseIf _AssignItemPermission Then
-                                        _TaskListAssignObj.__n8ac99317c1eaf9a81127e756(Me, Strings2.dnd(), New Object() {listContext})
+                                        _TaskListAssignObj.RunProcess(Me, Strings2.dnd(), New Object() {listContext})
                                     End If
                                 End If
                             Next
@@ -659,7 +659,7 @@ Public Class PermissionsForm
         _TaskListAssignObj = New BackgroundTask(True, ProcessStartThreadUsage.NewThread)
         ' Repaints the form before the request starts.
         Me.Refresh()
-        _TaskListAssignObj.__n8ac99317c1eaf9a81127e756(Me, requestType, requestObject)
+        _TaskListAssignObj.RunProcess(Me, requestType, requestObject)
     End Sub
 End Class
 End Namespace

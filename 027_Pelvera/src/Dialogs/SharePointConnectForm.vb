@@ -129,9 +129,9 @@ Public Class SharePointConnectForm
                 clientContext.Credentials = spCredentials
                 If isMigrationActivity Then
                     ' The context goes to the task as the only element of its argument array.
-                    SummaryTask.__n8ac99317c1eaf9a81127e756(Me, Strings2.dot(), New Object() {clientContext})
+                    SummaryTask.RunProcess(Me, Strings2.dot(), New Object() {clientContext})
                 Else
-                    SummaryTask.__n8ac99317c1eaf9a81127e756(Me, Strings2.dou(), New Object() {clientContext})
+                    SummaryTask.RunProcess(Me, Strings2.dou(), New Object() {clientContext})
                 End If
             End If
         Catch ex As Exception
@@ -144,7 +144,7 @@ Public Class SharePointConnectForm
 
     Private Function SelectOutputFile() As Boolean
 
-        SummaryTask.__n8ac99317c1eaf9a81127e756(Me, Strings2.dor(), Nothing)
+        SummaryTask.RunProcess(Me, Strings2.dor(), Nothing)
         ' Returns True only when resultPath is still empty after the task call.
         If String.IsNullOrEmpty(resultPath) Then
             Return True

@@ -908,7 +908,7 @@ Public Class ShareSelectionForm
     Private Sub RunTask(ByVal defaultValue As Object, ByVal culture As String)
         Me.ScanTask = New WizardViews.BackgroundTask(True, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.SingleThreadUsage)
         Me.Refresh()
-        Me.ScanTask.__n8ac99317c1eaf9a81127e756(Me, culture, defaultValue)
+        Me.ScanTask.RunProcess(Me, culture, defaultValue)
         Me.ScanTask = Nothing
     End Sub
     ''' <summary>

@@ -7,7 +7,7 @@ Namespace WizardViews
     Partial Public Class ProgressReporter
 
         ''' <summary>Starts a run with the screen's key (MetadataForm: StartProcess).</summary>
-        Public Sub __n8ac99317c1eaf9a81127e756(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+        Public Sub RunProcess(ByVal sender As Object, ByVal key As String, ByVal args As Object)
             Run(sender, key, args)
         End Sub
 

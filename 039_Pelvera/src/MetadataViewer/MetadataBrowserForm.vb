@@ -175,7 +175,7 @@ Partial Public Class MetadataBrowserForm
     Private Sub MetadataBrowserForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' Paints the form before the first load starts.
         Me.Refresh()
-        processStatusUpdater.__n8ac99317c1eaf9a81127e756(Me, ExportWizard.Strings2.ejd(), Nothing)
+        processStatusUpdater.RunProcess(Me, ExportWizard.Strings2.ejd(), Nothing)
     End Sub
 
     ''' <summary>
@@ -424,7 +424,7 @@ Partial Public Class MetadataBrowserForm
     ''' <param name="e">Event arguments of BackButton_Click event</param>
     ''' <remarks></remarks>
     Private Sub BackButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackButton.Click
-        processStatusUpdater.__n8ac99317c1eaf9a81127e756(Me, ExportWizard.Strings2.eeg(), Nothing)
+        processStatusUpdater.RunProcess(Me, ExportWizard.Strings2.eeg(), Nothing)
     End Sub
     ''' <summary>
     ''' Event fired while user clicks next
@@ -433,7 +433,7 @@ Partial Public Class MetadataBrowserForm
     ''' <param name="e">Event Arguments for the event </param>
     ''' <remarks></remarks>
     Private Sub NextButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextButton.Click
-        processStatusUpdater.__n8ac99317c1eaf9a81127e756(Me, ExportWizard.Strings2.eec(), Nothing)
+        processStatusUpdater.RunProcess(Me, ExportWizard.Strings2.eec(), Nothing)
     End Sub
 
     Private Sub ChangeButtonsEnabledStateEntry()

@@ -115,7 +115,7 @@ Partial Public Class ReferenceSettingsDialog
                 If Me.IsUrlWellFormed() Then
                     ' The command name passed here must match the one Notifier_BusyState checks,
                     ' or the load never runs.
-                    Me.Notifier.__n8ac99317c1eaf9a81127e756(Me, ResourceStrings.cyn(), Nothing)
+                    Me.Notifier.RunProcess(Me, ResourceStrings.cyn(), Nothing)
                 End If
             End If
         End If
@@ -311,7 +311,7 @@ Partial Public Class ReferenceSettingsDialog
         Me.Refresh()
         ' This name must match the batch branch in Notifier_BusyState, which runs the metadata
         ' table check.
-        Me.Notifier.__n8ac99317c1eaf9a81127e756(Me, ResourceStrings.dja(), Nothing)
+        Me.Notifier.RunProcess(Me, ResourceStrings.dja(), Nothing)
         Me.Refresh()
         WindowPaintLock.LockWindowPainting(Me.Handle)
 

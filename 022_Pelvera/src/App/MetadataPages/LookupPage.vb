@@ -208,7 +208,7 @@ Partial Public Class LookupPage
             ' Visible reads True only when ContentPanel and the page are shown too, so Delete mode
             ' never starts this task.
             If DateTimePanel.Visible = True Then
-                taskRunner.__n8ac99317c1eaf9a81127e756(Me, MessageText.bib(), Nothing)
+                taskRunner.RunProcess(Me, MessageText.bib(), Nothing)
             End If
             If taskSettings.Metadata.AttachmentOption Then
                 SetComboItem(AttachmentColumnBox, taskSettings.Metadata.AttachmentColumn)
@@ -463,7 +463,7 @@ Partial Public Class LookupPage
             Me.Cursor = Cursors.WaitCursor
             AppHost.WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
             Me.Refresh()
-            taskRunner.__n8ac99317c1eaf9a81127e756(Me, MessageText.blh(), Nothing)
+            taskRunner.RunProcess(Me, MessageText.blh(), Nothing)
             ' lastError and lookupSucceeded are filled by TaskRunner_DoWork for the task started
             ' above.
             If Not String.IsNullOrEmpty(lastError) Then

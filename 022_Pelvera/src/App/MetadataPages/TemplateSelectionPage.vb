@@ -111,8 +111,8 @@ Public Class TemplateSelectionPage
         objAdvancedSettingsDlg.ShowDialog(Me)
         ' After the dialog closes, both lists are rebuilt, using the action names that
         ' ActionRaised switches on.
-        _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bhv(), Nothing)
-        _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bid(), Nothing)
+        _taskRunner.RunProcess(Me, UiStrings.bhv(), Nothing)
+        _taskRunner.RunProcess(Me, UiStrings.bid(), Nothing)
 
     End Sub
     Private Sub ControlsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SeparateMetadataRadioButton.CheckedChanged, EmbeddedMetadataRadioButton.CheckedChanged
@@ -177,8 +177,8 @@ Public Class TemplateSelectionPage
 
             ' The lists are requested before the saved names are looked up below, because
             ' FindStringExact only finds items already in the combo boxes.
-            _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bhv(), Nothing)
-            _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bid(), Nothing)
+            _taskRunner.RunProcess(Me, UiStrings.bhv(), Nothing)
+            _taskRunner.RunProcess(Me, UiStrings.bid(), Nothing)
 
             ' First selects the embedded option, and every other value selects the separate
             ' option.

@@ -129,7 +129,7 @@ Partial Public Class WebServiceVerifyForm
                 End If
                 ' The result fields are read right after this call, so they must be filled in by
                 ' the time it returns.
-                mVerificationTask.__n8ac99317c1eaf9a81127e756(Me, "", Nothing)
+                mVerificationTask.RunProcess(Me, "", Nothing)
                 StatusLabel.Visible = True
                 WebServiceStatusPictureBox.Visible = True
                 StatusLabel.Text = ""
