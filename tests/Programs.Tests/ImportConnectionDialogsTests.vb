@@ -149,7 +149,7 @@ Public Class ImportConnectionDialogsTests
 
         Using dialog As New Dialogs.FileBrowserForm()
             dialog.SetWizardContext(New SourceModels.WizardContext(task))
-            dialog.SetDataService(__ncc4788e0565f8959b622c539.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
+            dialog.SetDataService(DataConnections.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
             dialog.Show()
             ' The tree's own connection (Shown) is refused; it is connected and its root expanded as LoadRemoteTree does.
             dialog.RemoteTree.SetConnection(manager)
@@ -195,7 +195,7 @@ Public Class ImportConnectionDialogsTests
 
         Using dialog As New Dialogs.FileBrowserForm()
             dialog.SetWizardContext(New SourceModels.WizardContext(task))
-            dialog.SetDataService(__ncc4788e0565f8959b622c539.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
+            dialog.SetDataService(DataConnections.DatabaseConnection.ForWeb(manager.Connect(SiteUrl), _credentials))
             dialog.Show()
             dialog.LocationTextBox.Text = source
             dialog.BrowseLocationButton.PerformClick()

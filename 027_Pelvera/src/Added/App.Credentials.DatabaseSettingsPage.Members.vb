@@ -14,13 +14,13 @@
 '   run's message (its error, else its warning);
 ' - ProfileStore: ProfileExists = ContainsUser, UpdateProfilePassword = UpdatePassword, StoreProfile =
 '   AddUser, GetStoredProfileNames = GetUserNames (016's profile store);
-' - __ncc4788e0565f8959b622c539.DatabaseConnection: Create(source, credentials) creates it,
+' - DataConnections.DatabaseConnection: Create(source, credentials) creates it,
 '   Open opens it: a source location that is no folder or file is refused (ApplicationException,
 '   the page's warning); Pelvera.DocKIT.Importing.FRXSASpaTOH = the source (its location). The page never sets its
 '   source (its half that would is in no file), so a run is refused with that warning.
 Imports System.Runtime.CompilerServices
 
-Namespace __ncc4788e0565f8959b622c539
+Namespace DataConnections
 
     Partial Public Class DatabaseConnection
         Implements IDisposable

@@ -48,11 +48,11 @@ Namespace Dialogs
     Partial Class FileBrowserForm
 
         ''' <summary>The connection the form holds (ActivityExport.ProjectSettings, as the page sets hold theirs): its site.</summary>
-        Public Property Pending As __ncc4788e0565f8959b622c539.DatabaseConnection Implements ActivityExport.ProjectSettings.Pending
+        Public Property Pending As DataConnections.DatabaseConnection Implements ActivityExport.ProjectSettings.Pending
             Get
                 Return shareDirectory
             End Get
-            Set(value As __ncc4788e0565f8959b622c539.DatabaseConnection)
+            Set(value As DataConnections.DatabaseConnection)
                 shareDirectory = value
             End Set
         End Property
@@ -92,7 +92,7 @@ Namespace Dialogs
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() NameTextBox.Text.Trim())))
             Dim valid As Boolean = CBool(Me.Invoke(New ResultDelegate(Of Boolean)(Function() ValidateRemoteUrl(destinationPath))))
             If Not valid Then Return
-            Dim library As __ncc4788e0565f8959b622c539.LibraryFolder = shareDirectory.Ifpm9(destinationPath)
+            Dim library As DataConnections.LibraryFolder = shareDirectory.Ifpm9(destinationPath)
             Dim listID As String = If(library Is Nothing, String.Empty, library.Library.GetID().ToString())
             Dim listTitle As String = If(library Is Nothing, String.Empty, library.Library.GetTitle())
             Dim sources As List(Of String) = CType(Me.Invoke(New ResultDelegate(Of List(Of String))(AddressOf SelectedSources)), List(Of String))

@@ -364,7 +364,7 @@ Namespace ActivityExport
 
 End Namespace
 
-Namespace __ncc4788e0565f8959b622c539
+Namespace DataConnections
 
     ''' <summary>The connection as FileBrowserForm holds it (its site): a connected destination web (ImportForm's
     ''' SiteDataResult) with the credentials the form connects its remote tree with.</summary>

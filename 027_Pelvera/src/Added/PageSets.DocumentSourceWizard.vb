@@ -129,7 +129,7 @@ Namespace ActivityExport
 
     ''' <summary>A page set holding the connection its database page opened (as MainTaskPage holds the opened web).</summary>
     Partial Public Interface ProjectSettings
-        Property Pending As __ncc4788e0565f8959b622c539.DatabaseConnection
+        Property Pending As DataConnections.DatabaseConnection
     End Interface
 
 End Namespace

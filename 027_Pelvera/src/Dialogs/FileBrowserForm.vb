@@ -130,7 +130,7 @@ Public Class FileBrowserForm
     Private selectAllUpdating As Boolean = False
 
     Private WithEvents taskRunner As WizardViews.BackgroundTask
-    Private shareDirectory As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Private shareDirectory As DataConnections.DatabaseConnection
     Private dataService As SourceModels.WizardContext
 
     ''' <summary>
@@ -162,14 +162,14 @@ Public Class FileBrowserForm
         dataService = value
     End Sub
 
-    Public Function GetDataService2() As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Public Function GetDataService2() As DataConnections.DatabaseConnection
         Return shareDirectory
     End Function
 
     ''' <summary>
     ''' Must be set before the form is shown, because LoadRemoteTree reads it.
     ''' </summary>
-    Public Sub SetDataService(ByVal value As __ncc4788e0565f8959b622c539.DatabaseConnection)
+    Public Sub SetDataService(ByVal value As DataConnections.DatabaseConnection)
         shareDirectory = value
     End Sub
 
@@ -1027,7 +1027,7 @@ Public Class FileBrowserForm
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
             shareDirectory.xvePU()
-            For Each site As __ncc4788e0565f8959b622c539.SiteList In shareDirectory.GetLists
+            For Each site As DataConnections.SiteList In shareDirectory.GetLists
                 Try
                     If site.__n44743630dc4ac83e8f128480 = 1 AndAlso Not site.IsHidden Then
 
@@ -1050,7 +1050,7 @@ Public Class FileBrowserForm
                 Strings2.cyk, Strings2.dat, ex.Message)
         End Try
     End Sub
-    Private Sub LoadRemoteFolders(ByVal parentNode As TreeNode, ByVal folder As __ncc4788e0565f8959b622c539.LibraryFolder)
+    Private Sub LoadRemoteFolders(ByVal parentNode As TreeNode, ByVal folder As DataConnections.LibraryFolder)
         Dim found As Boolean = False
 
         taskRunner.__nf0af8cc65dc0498c2851cd99(True)
@@ -1059,8 +1059,8 @@ Public Class FileBrowserForm
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
             folder.xvePU()
-            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of __ncc4788e0565f8959b622c539.LibraryFolder) = folder.__n599eb73049ecc196fe421b37
-            For Each subFolder As __ncc4788e0565f8959b622c539.LibraryFolder In folder.__n599eb73049ecc196fe421b37
+            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of DataConnections.LibraryFolder) = folder.__n599eb73049ecc196fe421b37
+            For Each subFolder As DataConnections.LibraryFolder In folder.__n599eb73049ecc196fe421b37
                 Try
 
                     Dim folderNode As New TreeNode(subFolder.RpBinZ)
@@ -1267,7 +1267,7 @@ Public Class FileBrowserForm
     End Sub
     Private Function ValidateRemoteUrl(ByRef url As String) As Boolean
         Dim isValid As Boolean = False
-        Dim folder As __ncc4788e0565f8959b622c539.LibraryFolder = Nothing
+        Dim folder As DataConnections.LibraryFolder = Nothing
 
         Try
             If Not String.IsNullOrEmpty(url) Then

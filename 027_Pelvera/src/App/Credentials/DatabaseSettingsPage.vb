@@ -44,7 +44,7 @@ Partial Friend Class DatabaseSettingsPage
 
     End Sub
 
-    Public ReadOnly Property ActiveConnection() As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Public ReadOnly Property ActiveConnection() As DataConnections.DatabaseConnection
         Get
             Return connection
         End Get
@@ -178,7 +178,7 @@ Partial Friend Class DatabaseSettingsPage
 
     End Sub
 
-    Dim connection As __ncc4788e0565f8959b622c539.DatabaseConnection
+    Dim connection As DataConnections.DatabaseConnection
 
     Private importSource As Pelvera.DocKIT.Importing.FRXSASpaTOH
     ''' <summary>
@@ -208,7 +208,7 @@ Partial Friend Class DatabaseSettingsPage
 
             End If
 
-            Me.connection = __ncc4788e0565f8959b622c539.DatabaseConnection.Create(Me.importSource, Me.ChosenCredentials)
+            Me.connection = DataConnections.DatabaseConnection.Create(Me.importSource, Me.ChosenCredentials)
 
             ' If this throws, the new connection is released and cleared.
             Try
