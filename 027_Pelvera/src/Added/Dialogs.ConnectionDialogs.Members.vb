@@ -280,7 +280,7 @@ Namespace SourceModels
         End Sub
 
         ''' <summary>The context's items: the task's items to import (a task's context), the name of a target.</summary>
-        Public Function __n3ade963cfeb01a2079936e1c() As ContextItems
+        Public Function GetImportItems() As ContextItems
             Return New ContextItems(Me)
         End Function
 

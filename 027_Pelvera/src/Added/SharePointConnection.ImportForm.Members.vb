@@ -195,7 +195,7 @@ Namespace SharePointConnection
     Friend Module ImportFormNames
 
         <Extension()>
-        Public Function __n3ade963cfeb01a2079936e1c(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.ItemsToImport
+        Public Function GetImportItems(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.ItemsToImport
             Return task.ItemsToImport
         End Function
 

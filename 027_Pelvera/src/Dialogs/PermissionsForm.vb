@@ -196,7 +196,7 @@ Public Class PermissionsForm
                     ' The stored value selects which accessor pair supplies the name and path. The
                     ' first branch leaves the path empty.
                     If SPOProcessInfo = Strings2.dno() Then
-                        SPOFolderName = spobjectinfo.__n3ade963cfeb01a2079936e1c().JVNoH()
+                        SPOFolderName = spobjectinfo.GetImportItems().JVNoH()
                     Else
                         SPOFolderName = spobjectinfo.__n37dc7b5b11110b0ea2442205().GetWebUrl()
                         SPOFolderPath = spobjectinfo.__n37dc7b5b11110b0ea2442205().RbGxkZ()

@@ -84,10 +84,10 @@ Public Class ImportForm
         End If
         Cursor.Current = Cursors.WaitCursor
         ItemsToImportGrid.AutoGenerateColumns = False
-        ItemsToImportGrid.DataSource = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
+        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().gdxfbZ()
         ' The table is accepted when the dialog opens, so Cancel's RejectChanges rolls back to
         ' this state and not to an older one.
-        _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().AcceptChanges()
+        _taskSettings.GetImportItems().gdxfbZ().AcceptChanges()
         ' Rows are shown in ascending order of the order column (UiText.cyt()). The move buttons
         ' take the row above or below in this display order as the neighbour.
         ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
@@ -225,7 +225,7 @@ Public Class ImportForm
         ' the designer's column order, so reordering the grid's columns changes what is passed.
         ' The item is identified by its source and destination pair. MultiSelect is off, so there
         ' is at most one selected row.
-        _taskSettings.__n3ade963cfeb01a2079936e1c().XiTT(CType(ItemsToImportGrid.SelectedRows(0).Cells(2).Value, String), CType(ItemsToImportGrid.SelectedRows(0).Cells(3).Value, String))
+        _taskSettings.GetImportItems().XiTT(CType(ItemsToImportGrid.SelectedRows(0).Cells(2).Value, String), CType(ItemsToImportGrid.SelectedRows(0).Cells(3).Value, String))
     End Sub
 
     ''' <summary>
@@ -237,7 +237,7 @@ Public Class ImportForm
         ' The clear task unbinds the grid, so the table is bound and sorted again here.
         Cursor.Current = Cursors.WaitCursor
         ItemsToImportGrid.AutoGenerateColumns = False
-        ItemsToImportGrid.DataSource = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
+        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().gdxfbZ()
         ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
         RefreshControlStates()
         Cursor.Current = Cursors.Default
@@ -368,7 +368,7 @@ Public Class ImportForm
             ItemsToImportGrid.AutoGenerateColumns = False
             ' The add task changes the import table, so the grid is rebound and re-sorted by the
             ' order column afterwards.
-            ItemsToImportGrid.DataSource = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
+            ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().gdxfbZ()
             ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
             RefreshControlStates()
             Cursor.Current = Cursors.Default
@@ -1203,7 +1203,7 @@ Public Class ImportForm
     Private Sub PopulateImages()
 
         Dim dr As DataRow
-        For Each dr In _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().Rows
+        For Each dr In _taskSettings.GetImportItems().gdxfbZ().Rows
             ' An existing directory uses the shared folder image unless its path, without trailing
             ' backslashes, ends with UiText.ded(). Everything else gets the shell icon for its
             ' path.
@@ -1334,7 +1334,7 @@ Public Class ImportForm
         Try
             ' The deletes report no per-row progress, so the progress dialog shows a marquee.
             processStatusUpdater.MarqueeStyle = True
-            drTbL = _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ()
+            drTbL = _taskSettings.GetImportItems().gdxfbZ()
             rows = drTbL.Rows
             docLibCount = rows.Count
             total_Item = docLibCount
@@ -1391,12 +1391,12 @@ Public Class ImportForm
             processStatusUpdater.OnProcessStatusUpdate(UiText.dfg())
             ' Accepting makes the current rows the new baseline, so a later RejectChanges reverts
             ' only edits made after this point.
-            _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().AcceptChanges()
+            _taskSettings.GetImportItems().gdxfbZ().AcceptChanges()
         ElseIf processName = UiText.dfh() Then
             processStatusUpdater.OnProcessStatusUpdate(UiText.dfi())
             ' Rejecting restores rows that Remove All marked Deleted. It also drops rows added
             ' since the last AcceptChanges and undoes order and folder-option edits.
-            _taskSettings.__n3ade963cfeb01a2079936e1c().gdxfbZ().RejectChanges()
+            _taskSettings.GetImportItems().gdxfbZ().RejectChanges()
         End If
     End Sub
 
