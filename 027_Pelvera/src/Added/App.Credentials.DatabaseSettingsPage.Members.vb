@@ -7,7 +7,7 @@
 '   writes: location = URL, default account = UseCurrentlyLoggedOnUser, profile = DomainUserName, protected (password
 '   kept in the profile store) = SaveCredentials; the page's half that sets settings (UpdateView) is in no file:
 '   written here, with the profile list and the site's values shown;
-' - __ndb357d044f04aac42e76b9f8() = GetWizard(); the base's __n7bd23336528e190ce2b46b27 = SetDirty (as
+' - __ndb357d044f04aac42e76b9f8() = GetWizard(); the base's MarkChanged = SetDirty (as
 '   App/Scheduling/CheckInOptionsPanel's); ClearValidationMark = the validation mark cleared; ChosenCredentials = the chosen account's
 '   credentials (the default account's, or the profile's name and password), handed to the form as the twin hands
 '   TaskWizardForm.Credential (App.Wizard.WizardForm.ChosenCredential = TaskWizardForm's Credential); LastConnectionMessage = the last connection
@@ -94,7 +94,7 @@ Namespace ReportData
     Partial Public Class WizardPageBase
 
         ''' <summary>Marks the page changed or unchanged (SetDirty).</summary>
-        Protected Sub __n7bd23336528e190ce2b46b27(ByVal value As Boolean)
+        Protected Sub MarkChanged(ByVal value As Boolean)
             SetDirty(value)
         End Sub
 

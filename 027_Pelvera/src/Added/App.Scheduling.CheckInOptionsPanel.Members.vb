@@ -5,11 +5,11 @@
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
 ' - the lock of the status choice (__nb1107989d6d49927846a8402) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
 '   and GetSite().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
-' - the panel's own __n7bd23336528e190ce2b46b27 = IsDirty.
+' - the panel's own MarkChanged = IsDirty.
 Namespace App.Scheduling
 
     Partial Class CheckInOptionsPanel
-        Private Sub __n7bd23336528e190ce2b46b27(ByVal value As Boolean)
+        Private Sub MarkChanged(ByVal value As Boolean)
             IsDirty = value
         End Sub
     End Class

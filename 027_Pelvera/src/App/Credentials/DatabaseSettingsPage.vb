@@ -134,7 +134,7 @@ Partial Friend Class DatabaseSettingsPage
         profilePanel.Enabled = useProfileRadioButton.Checked
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
         If (useProfileRadioButton.Checked = True) Then
 
@@ -151,7 +151,7 @@ Partial Friend Class DatabaseSettingsPage
 
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
 
     End Sub
@@ -160,7 +160,7 @@ Partial Friend Class DatabaseSettingsPage
 
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
         ' Setting Text raises this handler, so code that sets this Tag must do it after setting
         ' Text.
@@ -173,7 +173,7 @@ Partial Friend Class DatabaseSettingsPage
 
         ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
 
     End Sub
@@ -220,7 +220,7 @@ Partial Friend Class DatabaseSettingsPage
             End Try
 
 
-            __n7bd23336528e190ce2b46b27(True)
+            MarkChanged(True)
 
         Catch appEx As ApplicationException
 
@@ -309,7 +309,7 @@ Partial Friend Class DatabaseSettingsPage
 
     Private Sub ProtectCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ProtectCheckBox.CheckedChanged
 
-        MyBase.__n7bd23336528e190ce2b46b27(True)
+        MyBase.MarkChanged(True)
 
 
 

@@ -38,7 +38,7 @@ Friend Class CheckInOptionsPanel
                 CheckInDocumentOption.Enabled = False
             End If
 
-            Me.__n7bd23336528e190ce2b46b27(True)
+            Me.MarkChanged(True)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(TaskWizard.ResourceStrings.gma(), TaskWizard.ResourceStrings.ees(), ex.Message)
         Finally
@@ -59,11 +59,11 @@ Friend Class CheckInOptionsPanel
     End Sub
 
     Private Sub DocumentoptionAccessModifierCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckOutDocumentOption.CheckedChanged, CheckInDocumentOption.CheckedChanged, LeaveAsIsOption.CheckedChanged, PublishDocumentOption.CheckedChanged
-        Me.__n7bd23336528e190ce2b46b27(True)
+        Me.MarkChanged(True)
     End Sub
 
     Private Sub txtCheckInComments_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckInCommentsTextBox.TextChanged
-        Me.__n7bd23336528e190ce2b46b27(True)
+        Me.MarkChanged(True)
     End Sub
 
     Private Sub ShowMacroBuilderButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowMacroBuilderButton.Click
