@@ -535,7 +535,7 @@ namespace ListExport
                                 if (activeDirectories.Count > 0)
                                 {
                                     // Get Username And Password From AD Credentials
-                                    System.Net.NetworkCredential newtworkCrendetial = (System.Net.NetworkCredential)ExportContracts.CredentialResolver.__n09be94e686474b4080022170(activeDirectories[0].ProfileName);
+                                    System.Net.NetworkCredential newtworkCrendetial = (System.Net.NetworkCredential)ExportContracts.CredentialResolver.GetProfileCredential(activeDirectories[0].ProfileName);
 
                                     foreach (ADCredentialsInformaitons ADCredential in activeDirectories)
                                     {

@@ -444,7 +444,7 @@ namespace ListExport
                             // active operation is processing cloud/network path
                             if (mappedCredentialInfo != null)
                             {
-                                NetworkCredential remoteAccessCredentials = (NetworkCredential)CredentialResolver.__n09be94e686474b4080022170(mappedCredentialInfo[ExportStrings.ч()].ToString());
+                                NetworkCredential remoteAccessCredentials = (NetworkCredential)CredentialResolver.GetProfileCredential(mappedCredentialInfo[ExportStrings.ч()].ToString());
                                 // The account is passed as the domain and user name joined by a
                                 // separator string, together with the stored password.
                                 flag = NetworkLogon.LogonProvider.__n55a84a323be204bb26f1a2af(U9QmoZ, remoteAccessCredentials.Domain + ExportStrings.ι() + remoteAccessCredentials.UserName, remoteAccessCredentials.Password, ref connectionName, false);

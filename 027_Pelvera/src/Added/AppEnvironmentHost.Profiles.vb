@@ -24,7 +24,7 @@ Namespace AppEnvironmentHost
         End Function
 
         ''' <summary>The network credential of a stored profile.</summary>
-        Public Shared Function __n09be94e686474b4080022170(ByVal profileName As String) As ICredentials
+        Public Shared Function GetProfileCredential(ByVal profileName As String) As ICredentials
             Return GetNetworkCredential(profileName)
         End Function
 

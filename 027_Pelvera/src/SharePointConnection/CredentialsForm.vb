@@ -35,7 +35,7 @@ Public Class CredentialsForm
             ' A matching Tag means the password box holds only the placeholder, so the stored
             ' profile supplies the credentials and the typed text is ignored.
             If String.Compare(CStr(txtPassword.Tag), UiText.cxa(), StringComparison.InvariantCultureIgnoreCase) = 0 Then
-                Return AppEnvironmentHost.ProfileHelper.__n09be94e686474b4080022170(ProfileList.Text)
+                Return AppEnvironmentHost.ProfileHelper.GetProfileCredential(ProfileList.Text)
             Else
                 ' Otherwise the profile name is resolved to an account and domain and paired with
                 ' the typed password; if that lookup fails, execution falls through to the logged

@@ -118,7 +118,7 @@ Public Class UserImportForm
                     ' profile selection loads a credential; otherwise creden stays Nothing and the
                     ' lookup uses the current Windows identity.
                     If (ProfileList.SelectedIndex > 0) Then
-                        creden = AppEnvironmentHost.ProfileHelper.__n09be94e686474b4080022170(ProfileList.Text)
+                        creden = AppEnvironmentHost.ProfileHelper.GetProfileCredential(ProfileList.Text)
                     End If
 
 

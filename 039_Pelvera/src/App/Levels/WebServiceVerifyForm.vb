@@ -104,7 +104,7 @@ Partial Public Class WebServiceVerifyForm
                     If ((String.Compare(ResourceStrings.bfu(), PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0) _
                     And (CredentialStore.ProfileExists(uNameDomain))) Then
 
-                        mCredential = CredentialStore.__n09be94e686474b4080022170(uNameDomain)
+                        mCredential = CredentialStore.GetProfileCredential(uNameDomain)
                     Else
                         ' A name with the separator strictly inside is split at the first
                         ' separator. For "a<sep>b<sep>c", the domain is "a" and the user name is

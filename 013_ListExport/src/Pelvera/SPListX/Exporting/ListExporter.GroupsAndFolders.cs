@@ -61,7 +61,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    credential = (NetworkCredential)__na963f81adc3205f5338c655e.Qen7jZ.__n09be94e686474b4080022170(information.ProfileName);
+                                    credential = (NetworkCredential)__na963f81adc3205f5338c655e.Qen7jZ.GetProfileCredential(information.ProfileName);
                                     if (information.ProfileName.Contains(b.ar.μ()))
                                     {
                                         profileParts = information.ProfileName.Split(new char[] { '\\' });

@@ -735,7 +735,7 @@ namespace Pelvera.SPListX.Exporting
                 // Interactive runs keep the values gf and gg already hold.
                 if (isScheduledRun == true && hw.SourceSite.SaveCredentials == true)
                 {
-                    gg = __na963f81adc3205f5338c655e.Qen7jZ.__n09be94e686474b4080022170(hw.SourceSite.DomainUserName);
+                    gg = __na963f81adc3205f5338c655e.Qen7jZ.GetProfileCredential(hw.SourceSite.DomainUserName);
                     gf = gg;
                 }
                 rd();

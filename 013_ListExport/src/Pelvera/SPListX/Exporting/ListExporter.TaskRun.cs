@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
                 // credential saving enabled. Interactive runs keep the existing values.
                 if (isScheduledRun && fz.SourceSite.SaveCredentials)
                 {
-                    da = Qen7jZ.__n09be94e686474b4080022170(fz.SourceSite.DomainUserName);
+                    da = Qen7jZ.GetProfileCredential(fz.SourceSite.DomainUserName);
                     cz = da;
                 }
 
