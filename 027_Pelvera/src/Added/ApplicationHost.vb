@@ -60,7 +60,7 @@ Namespace ApplicationHost
         End Function
 
         ''' <summary>The access rules of a file or folder, explicit and inherited, by SID.</summary>
-        Public Function __nc1c4b7f7b342dc42cb45d03a(ByVal path As String) As System.Security.AccessControl.AuthorizationRuleCollection
+        Public Function GetAccessRules(ByVal path As String) As System.Security.AccessControl.AuthorizationRuleCollection
             Return GetAccessRuleCollection(path)
         End Function
 

@@ -576,7 +576,7 @@ Public Class PermissionsForm
             If _Typecode = 1 Then
                 ' Each rule's IdentityReference is cast to SecurityIdentifier. A rule with any
                 ' other identity type throws here and ends this folder's scan with a message box.
-                For Each folderUser As FileSystemAccessRule In _AclReader.__nc1c4b7f7b342dc42cb45d03a(_folderPath)
+                For Each folderUser As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
                     'Collect all the users
                     Dim UserName As String = _AclReader.__nb3c103adbcd9c3d157c6ac0f(successInfo, CType(folderUser.IdentityReference, SecurityIdentifier))
                     ' _Users stays unique across every folder and file visited.
@@ -594,7 +594,7 @@ Public Class PermissionsForm
                     Return
                 End If
             ElseIf _Typecode = 2 Then
-                For Each foldergrouplist As FileSystemAccessRule In _AclReader.__nc1c4b7f7b342dc42cb45d03a(_folderPath)
+                For Each foldergrouplist As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
                     Dim folderUserName = _AclReader.__nb3c103adbcd9c3d157c6ac0f(successInfo, CType(foldergrouplist.IdentityReference, SecurityIdentifier))
                     If Not _Users.Contains(folderUserName) Then
                         _Users.Add(folderUserName)
@@ -619,7 +619,7 @@ Public Class PermissionsForm
         Dim folderrights As System.Security.AccessControl.FileSystemRights
 
         ' There is no Try here, so errors go to the caller, which logs them per entry.
-        For Each folderUser As FileSystemAccessRule In _AclReader.__nc1c4b7f7b342dc42cb45d03a(_folderPath)
+        For Each folderUser As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
             ' FileSystemRights formats as a comma-separated flag list, such as "ReadAndExecute,
             ' Synchronize". _Roles therefore holds distinct combinations, not single rights.
             folderrights = _AclReader.ReadEffectiveRights(_folderPath, "", folderUser.IdentityReference.Value.ToString)

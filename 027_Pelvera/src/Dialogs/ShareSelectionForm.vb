@@ -273,9 +273,9 @@ Public Class ShareSelectionForm
         Dim issucess As Boolean = permissionReader.__nb0ef3b94f829c555e5a62b5f(filepath, itemUsername, Me.credential, realsharepath)
         Try
             If IsShared = 1 Then
-                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.__nc1c4b7f7b342dc42cb45d03a(filepath)
+                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(filepath)
                     Dim NTFSUsername As String
-                    ' The cast requires every rule from __nc1c4b7f7b342dc42cb45d03a to carry a
+                    ' The cast requires every rule from GetAccessRules to carry a
                     ' SecurityIdentifier. An NTAccount reference throws InvalidCastException,
                     ' which the Catch below turns into a message box.
                     NTFSUsername = permissionReader.__nb3c103adbcd9c3d157c6ac0f(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
@@ -294,7 +294,7 @@ Public Class ShareSelectionForm
                     Next
                 End If
             ElseIf IsShared = 2 Then
-                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.__nc1c4b7f7b342dc42cb45d03a(filepath)
+                For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(filepath)
                     Dim NTFSUsername As String
                     NTFSUsername = permissionReader.__nb3c103adbcd9c3d157c6ac0f(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
                     If Not Me.ownerList.Contains(NTFSUsername) Then
@@ -319,7 +319,7 @@ Public Class ShareSelectionForm
     End Sub
 
     Private Sub ReadLocalPermissions(ByVal localpath As String)
-        For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.__nc1c4b7f7b342dc42cb45d03a(localpath)
+        For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(localpath)
             ' Rights are collected as FileSystemRights.ToString flag names and deduplicated across
             ' all identities. Permissions therefore records which rights occur, not who holds
             ' them.
