@@ -248,7 +248,7 @@ Namespace ReportData
         End Function
 
         ''' <summary>The rows read.</summary>
-        Public Function __n7a2156450da1193e2069e826() As DataTable
+        Public Function GetTable() As DataTable
             Return _table
         End Function
 

@@ -287,10 +287,10 @@ Public Class PermissionsForm
                         ' When the column is present, each row's value is resolved through a
                         ' client connection. Otherwise the first column of each row is taken as a
                         ' principal name as is.
-                        If TargetList.__n7a2156450da1193e2069e826().Columns.Contains(Strings2.cxh()) Then
+                        If TargetList.GetTable().Columns.Contains(Strings2.cxh()) Then
                             Dim listItem As SiteItemInfo = Nothing
                             _StatusStrip = New ClientConnection(_SiteCredential, ActivityExport.bs.ble(), StsProvider.Office365, Nothing)
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 ' The previous item is disposed before the next lookup, so at most
                                 ' one item is held across iterations.
                                 If listItem IsNot Nothing Then
@@ -317,7 +317,7 @@ Public Class PermissionsForm
                                 listItem = Nothing
                             End If
                         Else
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 If _AssignListPermission Then
                                     ' No duplicate check is made here, unlike LoadExtraPrincipals.
                                     _DirectUsers.Add(TaskListRow(0).ToString())
@@ -338,8 +338,8 @@ Public Class PermissionsForm
                 Try
                     Dim TargetList As New ReportTableReader
                     If TargetList.__n2f38affb71f54931d61dea9e(SiteURL, LibName, False) Then
-                        If TargetList.__n7a2156450da1193e2069e826().Columns.Contains(Strings2.cxl()) Then
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                        If TargetList.GetTable().Columns.Contains(Strings2.cxl()) Then
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 If _AssignFolderPermission Then
                                     ' Strings2.dnk() becomes element 1, which the dne case parses
                                     ' as the type code.
@@ -349,7 +349,7 @@ Public Class PermissionsForm
                                 End If
                             Next
                         Else
-                            For Each TaskListRow As DataRow In TargetList.__n7a2156450da1193e2069e826().Rows
+                            For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 If _AssignFolderPermission Then
                                     _Users.Add(TaskListRow(0).ToString())
                                 Else
