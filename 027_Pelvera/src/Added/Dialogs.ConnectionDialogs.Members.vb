@@ -315,7 +315,7 @@ Namespace SourceModels
         End Function
 
         ''' <summary>The task's items to import (source, destination, sort order …).</summary>
-        Public Function __n56cc21f2fc2ccf96ed248524() As DataTable
+        Public Function GetContentTable() As DataTable
             Return _context.Task.ItemsToImport.ContentTable
         End Function
 

@@ -212,7 +212,7 @@ Public Class FileBrowserForm
         ItemGrid.AutoGenerateColumns = False
         ' AutoGenerateColumns is off, so only the columns from InitializeComponent appear, matched
         ' to the table by DataPropertyName.
-        ItemGrid.DataSource = dataService.GetImportItems.__n56cc21f2fc2ccf96ed248524()
+        ItemGrid.DataSource = dataService.GetImportItems.GetContentTable()
         ' Rows are always shown in sort-key order; the move buttons work only by changing that
         ' hidden column.
         ItemGrid.Sort(ItemGrid.Columns(Strings2.cts), System.ComponentModel.ListSortDirection.Ascending)
@@ -333,7 +333,7 @@ Public Class FileBrowserForm
         Me.Refresh()
         Cursor.Current = Cursors.WaitCursor
         ItemGrid.AutoGenerateColumns = False
-        ItemGrid.DataSource = dataService.GetImportItems.__n56cc21f2fc2ccf96ed248524()
+        ItemGrid.DataSource = dataService.GetImportItems.GetContentTable()
         ItemGrid.Sort(ItemGrid.Columns(Strings2.cts), System.ComponentModel.ListSortDirection.Ascending)
         UpdateButtons()
         Cursor.Current = Cursors.Default
@@ -442,7 +442,7 @@ Public Class FileBrowserForm
             Me.Refresh()
             Cursor.Current = Cursors.WaitCursor
             ItemGrid.AutoGenerateColumns = False
-            ItemGrid.DataSource = dataService.GetImportItems.__n56cc21f2fc2ccf96ed248524()
+            ItemGrid.DataSource = dataService.GetImportItems.GetContentTable()
             ItemGrid.Sort(ItemGrid.Columns(Strings2.cts), System.ComponentModel.ListSortDirection.Ascending)
             UpdateButtons()
             Cursor.Current = Cursors.Default
@@ -1318,7 +1318,7 @@ Public Class FileBrowserForm
 
         Try
             taskRunner.SetMarqueeStyle(True)
-            table = dataService.GetImportItems.__n56cc21f2fc2ccf96ed248524()
+            table = dataService.GetImportItems.GetContentTable()
             rows = table.Rows
             rowCount = rows.Count
             rowTotal = rowCount
@@ -1374,12 +1374,12 @@ Public Class FileBrowserForm
             Case Strings2.czg
                 taskRunner.__na8681e1addc28b345904a4d2(Strings2.czh)
                 ' AcceptChanges makes every pending add, edit and delete in the table permanent.
-                dataService.GetImportItems.__n56cc21f2fc2ccf96ed248524().AcceptChanges()
+                dataService.GetImportItems.GetContentTable().AcceptChanges()
             Case Strings2.czi
                 taskRunner.__na8681e1addc28b345904a4d2(Strings2.czj)
                 ' RejectChanges undoes every change since the last accept, including rows deleted
                 ' by ClearGridRows.
-                dataService.GetImportItems.__n56cc21f2fc2ccf96ed248524().RejectChanges()
+                dataService.GetImportItems.GetContentTable().RejectChanges()
         End Select
 
     End Sub
