@@ -769,7 +769,7 @@ namespace ListUpdaterEngine
                         __n9571a7e38acef1757c493517.LibraryFolder sitem = e as __n9571a7e38acef1757c493517.LibraryFolder;
                         // The library's own root item takes its location, name and hd from fq
                         // instead of from item values.
-                        if (sitem.Equals(fq.__n146b601a6eddf6b8feebfbba()))
+                        if (sitem.Equals(fq.GetRootFolder()))
                         {
                             he = fq.GetWeb().__n35486bd99d56c30be7b46863();
                             hf = fq.BYp5WZ();

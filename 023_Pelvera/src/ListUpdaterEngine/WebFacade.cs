@@ -1332,7 +1332,7 @@ namespace ListUpdaterEngine
                     _exceptionMessage = "";
                     // The root folder gets its own message; any other item counts the same and
                     // gets the generic one.
-                    if (Item.Equals(_dockitListManagement.__n146b601a6eddf6b8feebfbba()))
+                    if (Item.Equals(_dockitListManagement.GetRootFolder()))
                     {
                         _resultMessage = "Root folder updated.";
                     }

@@ -422,7 +422,7 @@ Namespace DataConnections
         End Function
 
         ''' <summary>The list as a folder of the tree.</summary>
-        Public Function __n146b601a6eddf6b8feebfbba() As LibraryFolder
+        Public Function GetRootFolder() As LibraryFolder
             Return New LibraryFolder(_list.RootFolder().Library)
         End Function
     End Class

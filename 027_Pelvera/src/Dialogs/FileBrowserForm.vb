@@ -1035,7 +1035,7 @@ Public Class FileBrowserForm
                         Dim siteNode As New TreeNode(site.GetDisplayName)
                         siteNode.ImageKey = Strings2.dar
                         siteNode.SelectedImageKey = Strings2.dar
-                        siteNode.Tag = site.__n146b601a6eddf6b8feebfbba
+                        siteNode.Tag = site.GetRootFolder
                         siteNode.Nodes.Add(Nothing, Strings2.dam, Strings2.cyy, Strings2.cyy)
 
                         RemoteTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), siteNode)

@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(source.GetType()))
                     {
                         sourceList = (__n9571a7e38acef1757c493517.SiteList)source;
-                        folder = sourceList.__n146b601a6eddf6b8feebfbba();
+                        folder = sourceList.GetRootFolder();
                         createdDate = DateTime.Now;
                         modifiedDate = DateTime.Now;
                         exportItemFolder = fz.Metadata.MetadataType == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType.View || (fz.FileOptions.ExportPhysicalFile && !fz.Metadata.CreateMetadataFile && !(fz.ViewOptions.ViewOptionType == Pelvera.SPListX.Exporting.Model.ViewOptions.ExportViewOption.DoNotExportView));

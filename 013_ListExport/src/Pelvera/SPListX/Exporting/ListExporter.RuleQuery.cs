@@ -69,7 +69,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(obj.GetType()))
                     {
                         previousVersionInfo = (__n9571a7e38acef1757c493517.SiteList)obj;
-                        listItem = previousVersionInfo.__n146b601a6eddf6b8feebfbba();
+                        listItem = previousVersionInfo.GetRootFolder();
                         // Versions carry no dates of their own here, so any retained created or
                         // modified date becomes the current time.
                         createdDate = DateTime.Now;

@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
                                     // the last loaded list.
                                     if (remoteObject == null || remoteObjectType == RemoteObjectType.Web)
                                     {
-                                        listName = currentList == null ? string.Empty : currentList.__n146b601a6eddf6b8feebfbba().__na125081a0ea7a5c88b26f709();
+                                        listName = currentList == null ? string.Empty : currentList.GetRootFolder().__na125081a0ea7a5c88b26f709();
                                         url = ResultRemarks == b.ar.aab() ? b.ar.bao() : ResultRemarks;
                                         eo = b.ar.acw();
                                         ResultNumber = -700;
