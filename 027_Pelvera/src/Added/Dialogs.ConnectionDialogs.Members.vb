@@ -14,7 +14,7 @@
 '   <web URL>/<list name>); its items (a task context's items to import, FileBrowserForm's grid) and its task's site;
 ' - FileBrowserForm's remote tree (DestinationTrees.RemoteTreeView, the destination tree of ImportForm,
 '   DestinationTreeControl, over the dialog's connection) and its site (DatabaseConnection – Partial, DatabaseSettingsPage's
-'   connection – of a connected web: its libraries, a library by URL), SourceModels.__nfeef056d8539f510519c45c4 (the
+'   connection – of a connected web: its libraries, a library by URL), SourceModels.ITaskSettingsForm (the
 '   form's marker contract: the form implements no member of it).
 Imports System.Net
 Imports System.Runtime.CompilerServices
@@ -264,7 +264,7 @@ End Namespace
 Namespace SourceModels
 
     ''' <summary>FileBrowserForm's contract (the form implements none of its members).</summary>
-    Public Interface __nfeef056d8539f510519c45c4
+    Public Interface ITaskSettingsForm
     End Interface
 
     Partial Public Class WizardContext

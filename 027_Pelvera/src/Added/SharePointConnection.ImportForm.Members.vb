@@ -8,7 +8,7 @@ Imports Pelvera.SharePoint.Remoting.UI
 Namespace ImportModel
 
     ''' <summary>The holder of a task's settings, as ImportForm implements it (its opener sets the task).</summary>
-    Public Interface __nfeef056d8539f510519c45c4
+    Public Interface ITaskSettingsForm
         Inherits ITaskSettingsOwner
     End Interface
 

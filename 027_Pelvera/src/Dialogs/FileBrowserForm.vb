@@ -5,7 +5,7 @@ Imports App.Wizard
 
 Namespace Dialogs
 Public Class FileBrowserForm
-    Implements SourceModels.__nfeef056d8539f510519c45c4
+    Implements SourceModels.ITaskSettingsForm
     Implements ActivityExport.ProjectSettings
 
 #Region " Declarations "

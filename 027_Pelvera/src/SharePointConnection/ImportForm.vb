@@ -10,7 +10,7 @@ Imports TaskWizard
 
 Namespace SharePointConnection
 Public Class ImportForm
-    Implements ImportModel.__nfeef056d8539f510519c45c4, ActivityExport.IImportView
+    Implements ImportModel.ITaskSettingsForm, ActivityExport.IImportView
 #Region " Variables & Properties"
 
     Private _taskSettings As ImportModel.ContentSource
@@ -1773,7 +1773,7 @@ Public Class ImportForm
     ''' This must be set before the dialog is shown, because Shown and the add and remove code read
     ''' it without a check.
     ''' </summary>
-    Public Property Tasksettings() As ImportModel.ContentSource Implements ImportModel.__nfeef056d8539f510519c45c4.Tasksettings
+    Public Property Tasksettings() As ImportModel.ContentSource Implements ImportModel.ITaskSettingsForm.Tasksettings
         Get
             Return Me._taskSettings
         End Get
