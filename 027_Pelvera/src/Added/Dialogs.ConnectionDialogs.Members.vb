@@ -439,7 +439,7 @@ Namespace DataConnections
         End Sub
 
         ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
-        Public Function __n599eb73049ecc196fe421b37() As System.Collections.ObjectModel.ReadOnlyCollection(Of LibraryFolder)
+        Public Function GetSubFolders() As System.Collections.ObjectModel.ReadOnlyCollection(Of LibraryFolder)
             Return New System.Collections.ObjectModel.ReadOnlyCollection(Of LibraryFolder)(New List(Of LibraryFolder))
         End Function
 

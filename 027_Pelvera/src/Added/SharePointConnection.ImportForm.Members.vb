@@ -104,7 +104,7 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
-        Public Function __n599eb73049ecc196fe421b37() As __nd5b5de99d2c183148bb68d4d
+        Public Function GetSubFolders() As __nd5b5de99d2c183148bb68d4d
             Return New __nd5b5de99d2c183148bb68d4d()
         End Function
 

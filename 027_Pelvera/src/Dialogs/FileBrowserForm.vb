@@ -1059,8 +1059,8 @@ Public Class FileBrowserForm
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
             folder.xvePU()
-            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of DataConnections.LibraryFolder) = folder.__n599eb73049ecc196fe421b37
-            For Each subFolder As DataConnections.LibraryFolder In folder.__n599eb73049ecc196fe421b37
+            Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of DataConnections.LibraryFolder) = folder.GetSubFolders
+            For Each subFolder As DataConnections.LibraryFolder In folder.GetSubFolders
                 Try
 
                     Dim folderNode As New TreeNode(subFolder.RpBinZ)

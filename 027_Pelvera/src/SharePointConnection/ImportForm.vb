@@ -1038,8 +1038,8 @@ Public Class ImportForm
         Dim subFolders As __n9571a7e38acef1757c493517.__nd5b5de99d2c183148bb68d4d
         Try
             list.Dispose()
-            subFolders = list.__n599eb73049ecc196fe421b37()
-            For Each folders As __n9571a7e38acef1757c493517.LibraryFolder In list.__n599eb73049ecc196fe421b37()
+            subFolders = list.GetSubFolders()
+            For Each folders As __n9571a7e38acef1757c493517.LibraryFolder In list.GetSubFolders()
                 Try
                     child = New TreeNode(folders.RpBinZ())
                     child.ImageKey = UiText.dee()     ' -- Added for Folder Images
