@@ -14,11 +14,6 @@ Namespace Controls2
             Me.HighlightIndex = index
         End Sub
 
-        ''' <summary>The item property that names an item's group.</summary>
-        Public Sub __nddc3de60da903d9d691de45c(ByVal groupMember As String)
-            Me.GroupMember = groupMember
-        End Sub
-
         ''' <summary>The list's items.</summary>
         Public Sub Io5fw(ByVal source As Object)
             Me.DataSource = source

@@ -122,7 +122,7 @@ Partial Class SetValueForm
         '
         Me.GCBSource.MQZQi(System.Windows.Forms.DrawMode.OwnerDrawVariable)
         Me.GCBSource.FormattingEnabled = True
-        Me.GCBSource.__nddc3de60da903d9d691de45c("")
+        Me.GCBSource.SetGroupMember("")
         Me.GCBSource.XVFYK(0)
         Me.GCBSource.Location = New System.Drawing.Point(115, 16)
         Me.GCBSource.Name = Global.TaskWizard.ResourceStrings.emd()

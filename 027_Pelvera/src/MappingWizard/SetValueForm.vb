@@ -197,7 +197,7 @@ Partial Public Class SetValueForm
             ' time so the combo picks up the rebuilt collection.
             GCBSource.ValueMember = ResourceStrings.eju()
             GCBSource.DisplayMember = ResourceStrings.ebj()
-            GCBSource.__nddc3de60da903d9d691de45c(ResourceStrings.ejv())
+            GCBSource.SetGroupMember(ResourceStrings.ejv())
             GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
 
             If viewConfig IsNot Nothing Then
@@ -307,7 +307,7 @@ Partial Public Class SetValueForm
 
                 GCBSource.ValueMember = ResourceStrings.eju()
                 GCBSource.DisplayMember = ResourceStrings.ebj()
-                GCBSource.__nddc3de60da903d9d691de45c(ResourceStrings.ejv())
+                GCBSource.SetGroupMember(ResourceStrings.ejv())
                 GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
 
                 Dim ds As ItemDescriptor = Me._measureCollection.Where(Function(x) x.Group = If(selectedGroup = ResourceStrings.ekh(), ResourceStrings.ejs(), selectedGroup) And x.Display = selectedDisplay) _
@@ -443,7 +443,7 @@ Partial Public Class SetValueForm
 
                         Me.GCBSource.ValueMember = ResourceStrings.eju()
                         Me.GCBSource.DisplayMember = ResourceStrings.ebj()
-                        Me.GCBSource.__nddc3de60da903d9d691de45c(ResourceStrings.ejv())
+                        Me.GCBSource.SetGroupMember(ResourceStrings.ejv())
                         Me.GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
 
                         ' The handler is detached while the selection is set from code, so the
