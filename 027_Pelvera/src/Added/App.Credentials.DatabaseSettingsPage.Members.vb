@@ -7,7 +7,7 @@
 '   writes: location = URL, default account = UseCurrentlyLoggedOnUser, profile = DomainUserName, protected (password
 '   kept in the profile store) = SaveCredentials; the page's half that sets settings (UpdateView) is in no file:
 '   written here, with the profile list and the site's values shown;
-' - __ndb357d044f04aac42e76b9f8() = GetWizard(); the base's MarkChanged = SetDirty (as
+' - GetWizardHost() = GetWizard(); the base's MarkChanged = SetDirty (as
 '   App/Scheduling/CheckInOptionsPanel's); ClearValidationMark = the validation mark cleared; ChosenCredentials = the chosen account's
 '   credentials (the default account's, or the profile's name and password), handed to the form as the twin hands
 '   TaskWizardForm.Credential (App.Wizard.WizardForm.ChosenCredential = TaskWizardForm's Credential); LastConnectionMessage = the last connection
@@ -163,7 +163,7 @@ Namespace App.Credentials
         ''' <summary>The page set's site values: the default account or a profile, and the location.</summary>
         Public Overrides Sub UpdateView()
             MyBase.UpdateView()
-            settings = CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings)
+            settings = CType(GetWizardHost(), ActivityExport.ProjectSettings)
             LoadProfiles()
             Dim site As Pelvera.Dockit.Importing.Model.SiteDetails = settings.GetSite()
             useDefaultRadioButton.Checked = site.UseCurrentlyLoggedOnUser
@@ -173,7 +173,7 @@ Namespace App.Credentials
             locationTextBox.Text = site.URL
         End Sub
 
-        Private Function __ndb357d044f04aac42e76b9f8() As SourceModels.WizardHost
+        Private Function GetWizardHost() As SourceModels.WizardHost
             Return GetWizard()
         End Function
 

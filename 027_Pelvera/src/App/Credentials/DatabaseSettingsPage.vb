@@ -113,11 +113,11 @@ Partial Friend Class DatabaseSettingsPage
 
 
         ' This is Nothing if no connection run has completed.
-        CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings).Pending = connection
+        CType(GetWizardHost(), ActivityExport.ProjectSettings).Pending = connection
 
         CType(Me.ParentForm, Global.App.Wizard.WizardForm).ChosenCredential = Me.ChosenCredentials
 
-        __ndb357d044f04aac42e76b9f8().SetDirty(Me)
+        GetWizardHost().SetDirty(Me)
 
 
     End Sub
