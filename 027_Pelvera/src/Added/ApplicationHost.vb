@@ -65,7 +65,7 @@ Namespace ApplicationHost
         End Function
 
         ''' <summary>The account name of a SID on a machine.</summary>
-        Public Function __nb3c103adbcd9c3d157c6ac0f(ByVal machineName As String, ByVal sid As System.Security.Principal.SecurityIdentifier) As String
+        Public Function ResolveAccountName(ByVal machineName As String, ByVal sid As System.Security.Principal.SecurityIdentifier) As String
             Return GetAccountName(machineName, sid)
         End Function
 

@@ -578,7 +578,7 @@ Public Class PermissionsForm
                 ' other identity type throws here and ends this folder's scan with a message box.
                 For Each folderUser As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
                     'Collect all the users
-                    Dim UserName As String = _AclReader.__nb3c103adbcd9c3d157c6ac0f(successInfo, CType(folderUser.IdentityReference, SecurityIdentifier))
+                    Dim UserName As String = _AclReader.ResolveAccountName(successInfo, CType(folderUser.IdentityReference, SecurityIdentifier))
                     ' _Users stays unique across every folder and file visited.
                     If Not _Users.Contains(UserName) Then
                         _Users.Add(UserName)
@@ -595,7 +595,7 @@ Public Class PermissionsForm
                 End If
             ElseIf _Typecode = 2 Then
                 For Each foldergrouplist As FileSystemAccessRule In _AclReader.GetAccessRules(_folderPath)
-                    Dim folderUserName = _AclReader.__nb3c103adbcd9c3d157c6ac0f(successInfo, CType(foldergrouplist.IdentityReference, SecurityIdentifier))
+                    Dim folderUserName = _AclReader.ResolveAccountName(successInfo, CType(foldergrouplist.IdentityReference, SecurityIdentifier))
                     If Not _Users.Contains(folderUserName) Then
                         _Users.Add(folderUserName)
                     End If

@@ -278,7 +278,7 @@ Public Class ShareSelectionForm
                     ' The cast requires every rule from GetAccessRules to carry a
                     ' SecurityIdentifier. An NTAccount reference throws InvalidCastException,
                     ' which the Catch below turns into a message box.
-                    NTFSUsername = permissionReader.__nb3c103adbcd9c3d157c6ac0f(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
+                    NTFSUsername = permissionReader.ResolveAccountName(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
                     If Not Me.Owners.Contains(NTFSUsername) Then
                         Me.Owners.Add(NTFSUsername)
                     End If
@@ -296,7 +296,7 @@ Public Class ShareSelectionForm
             ElseIf IsShared = 2 Then
                 For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(filepath)
                     Dim NTFSUsername As String
-                    NTFSUsername = permissionReader.__nb3c103adbcd9c3d157c6ac0f(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
+                    NTFSUsername = permissionReader.ResolveAccountName(itemUsername, CType(rule.IdentityReference, System.Security.Principal.SecurityIdentifier))
                     If Not Me.ownerList.Contains(NTFSUsername) Then
                         Me.ownerList.Add(NTFSUsername)
                     End If
