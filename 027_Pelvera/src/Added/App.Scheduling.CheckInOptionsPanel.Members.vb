@@ -1,7 +1,7 @@
 ' What the other-version check-in options panel (App/Scheduling/CheckInOptionsPanel; the same panel as App/Credentials/
 ' DocumentStatusPanel on another model) calls under hashed names and no file holds, joined to 010's task model member for
 ' member as its built twin (Wizard/Pages/DocumentStatusPage) reads the same options:
-' - GetFileOptions = the task's file options (010's FileOptions; FileOptionsAccessor: GetDocumentStatus / __nfe6220c41a8b9192a20b3e31 = DocumentStatus read /
+' - GetFileOptions = the task's file options (010's FileOptions; FileOptionsAccessor: GetDocumentStatus / SetDocumentStatus = DocumentStatus read /
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
 ' - the lock of the status choice (__nb1107989d6d49927846a8402) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
 '   and GetSite().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
@@ -26,7 +26,7 @@ Namespace App.Scheduling
             Return _options.DocumentStatus
         End Function
 
-        Public Sub __nfe6220c41a8b9192a20b3e31(ByVal value As Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)
+        Public Sub SetDocumentStatus(ByVal value As Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)
             _options.DocumentStatus = value
         End Sub
     End Class

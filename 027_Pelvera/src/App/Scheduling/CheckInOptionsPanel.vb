@@ -52,9 +52,9 @@ Friend Class CheckInOptionsPanel
         ' fileSettings is only assigned in UpdateView, so UpdateView must run first. If neither
         ' check-out nor check-in is selected, the stored status is left unchanged.
         If CheckOutDocumentOption.Checked Then
-            fileSettings.__nfe6220c41a8b9192a20b3e31(App2.FileSettingsTypes.DocumentStatusOptions.CheckOut)
+            fileSettings.SetDocumentStatus(App2.FileSettingsTypes.DocumentStatusOptions.CheckOut)
         ElseIf CheckInDocumentOption.Checked Then
-            fileSettings.__nfe6220c41a8b9192a20b3e31(App2.FileSettingsTypes.DocumentStatusOptions.CheckIn)
+            fileSettings.SetDocumentStatus(App2.FileSettingsTypes.DocumentStatusOptions.CheckIn)
         End If
     End Sub
 
