@@ -288,7 +288,7 @@ Partial Public Class ImportResultsForm
         Else
             Dim samplesize As Long
             samplesize = Long.Parse(If(String.IsNullOrEmpty(dcSize) Or dcSize = ResourceStrings.drm(), ResourceStrings.drm(), dcSize))
-            dcfilesize = FileUtilities.__nf5bff13e1e5e662d62f4595e(samplesize)
+            dcfilesize = FileUtilities.FormatBytes(samplesize)
         End If
         If detailsPageCount = 0 And errorPageCount = 1 Then
             totalpages = String.Format(ResourceStrings.eib(), errorPageCount)
@@ -1307,7 +1307,7 @@ Partial Public Class ImportResultsForm
             Else
                 Dim samplesize As Long
                 samplesize = dcSize
-                dcfilesize = FileUtilities.__nf5bff13e1e5e662d62f4595e(samplesize)
+                dcfilesize = FileUtilities.FormatBytes(samplesize)
             End If
         Catch ex As Exception
             dcfilesize = ResourceStrings.Η()

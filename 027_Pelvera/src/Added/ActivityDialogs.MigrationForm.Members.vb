@@ -281,7 +281,7 @@ Namespace FileSystemUtilities
         End Function
 
         Public Shared Function FormatSize(ByVal size As Long) As String
-            Return __nf5bff13e1e5e662d62f4595e(size)
+            Return FormatBytes(size)
         End Function
 
         Public Shared Function GetDisplayName(ByVal path As String, ByVal withExtension As Boolean) As String

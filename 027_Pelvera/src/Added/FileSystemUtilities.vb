@@ -31,7 +31,7 @@ Namespace FileSystemUtilities
         End Function
 
         ''' <summary>A size in bytes as text (B, KB, MB, GB, TB).</summary>
-        Public Shared Function __nf5bff13e1e5e662d62f4595e(ByVal size As Long) As String
+        Public Shared Function FormatBytes(ByVal size As Long) As String
             Return Pelvera.Windows.Application.Usage.ProductStatisticsManager.ConvertSize(size.ToString(Globalization.CultureInfo.InvariantCulture))
         End Function
     End Class
