@@ -104,8 +104,8 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
-        Public Function GetSubFolders() As __nd5b5de99d2c183148bb68d4d
-            Return New __nd5b5de99d2c183148bb68d4d()
+        Public Function GetSubFolders() As SubFolderList
+            Return New SubFolderList()
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -113,7 +113,7 @@ Namespace __n9571a7e38acef1757c493517
     End Class
 
     ''' <summary>A folder's sub-folders.</summary>
-    Public Class __nd5b5de99d2c183148bb68d4d
+    Public Class SubFolderList
         Inherits List(Of LibraryFolder)
     End Class
 

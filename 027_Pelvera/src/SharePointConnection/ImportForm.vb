@@ -1035,7 +1035,7 @@ Public Class ImportForm
         DestinationTreeView.Invoke(New ClearNodeNodes(AddressOf node.Nodes.Clear))
 
         Dim child As TreeNode
-        Dim subFolders As __n9571a7e38acef1757c493517.__nd5b5de99d2c183148bb68d4d
+        Dim subFolders As __n9571a7e38acef1757c493517.SubFolderList
         Try
             list.Dispose()
             subFolders = list.GetSubFolders()
