@@ -232,7 +232,7 @@ Partial Public Class ImportResultsForm
             dcfileCount = 0
             Select Case selectQuery
                 Case ResourceStrings.Θ()
-                    If FileUtilities.__n83b6b06d24f382813d6cd25f(Filter) Then
+                    If FileUtilities.IsFile(Filter) Then
                         dcfileCount = FileUtilities.__n60376d5b105393ac95f9cda1(Filter)
                     Else
                         s = FileUtilities.EnumerateFiles(Filter, SearchOption.AllDirectories, dcfileCount).Count
@@ -1256,10 +1256,10 @@ Partial Public Class ImportResultsForm
                         Dim t As Integer = 0
                         Dim dcfileCount As Long = 0
                         myClickcount(Filterpath, querystring, c, t, dcfileCount)
-                        ' When FileUtilities.__n83b6b06d24f382813d6cd25f accepts the path, only
+                        ' When FileUtilities.IsFile accepts the path, only
                         ' the size is shown. Otherwise the counts and size share the egm format
                         ' that GetTotalPageCount also uses.
-                        If (FileUtilities.__n83b6b06d24f382813d6cd25f(Filterpath)) Then
+                        If (FileUtilities.IsFile(Filterpath)) Then
                             rowData(2) = GetByteSize(dcfileCount)
                         Else
                             rowData(2) = String.Format(ResourceStrings.egm(), c, t, GetByteSize(dcfileCount))

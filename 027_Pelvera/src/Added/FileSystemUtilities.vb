@@ -12,7 +12,7 @@ Namespace FileSystemUtilities
         End Sub
 
         ''' <summary>True when the path names a file (not a folder).</summary>
-        Public Shared Function __n83b6b06d24f382813d6cd25f(ByVal path As String) As Boolean
+        Public Shared Function IsFile(ByVal path As String) As Boolean
             Return File.Exists(path)
         End Function
 
