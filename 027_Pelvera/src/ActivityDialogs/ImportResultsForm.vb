@@ -233,14 +233,14 @@ Partial Public Class ImportResultsForm
             Select Case selectQuery
                 Case ResourceStrings.Θ()
                     If FileUtilities.IsFile(Filter) Then
-                        dcfileCount = FileUtilities.__n60376d5b105393ac95f9cda1(Filter)
+                        dcfileCount = FileUtilities.GetFileLength(Filter)
                     Else
                         s = FileUtilities.EnumerateFiles(Filter, SearchOption.AllDirectories, dcfileCount).Count
                         total = DirectoryCounter.IL1sN(Filter, SearchOption.AllDirectories).Count
                     End If
 
                 Case ResourceStrings.Ϋ()
-                    dcfileCount = FileUtilities.__n60376d5b105393ac95f9cda1(Filter)
+                    dcfileCount = FileUtilities.GetFileLength(Filter)
                     s = 1
                     total = 0
 

@@ -316,7 +316,7 @@ Namespace FileSystemUtilities
         End Function
 
         Public Shared Function GetSize(ByVal path As String) As Long
-            Return __n60376d5b105393ac95f9cda1(path)
+            Return GetFileLength(path)
         End Function
     End Class
 

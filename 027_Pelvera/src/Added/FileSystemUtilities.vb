@@ -17,7 +17,7 @@ Namespace FileSystemUtilities
         End Function
 
         ''' <summary>The size of a file in bytes.</summary>
-        Public Shared Function __n60376d5b105393ac95f9cda1(ByVal path As String) As Long
+        Public Shared Function GetFileLength(ByVal path As String) As Long
             Return New FileInfo(path).Length
         End Function
 
