@@ -92,7 +92,7 @@ Friend NotInheritable Class SiteContentReader
 
     ''' <summary>The site's visible lists (2) and what they hold: folders (0) and files (1) of libraries, items (3) of
     ''' other lists; the reason comes back in errorDescription when the site can't be read.</summary>
-    Public Shared Function __na9f1ad0e20beaf42fa4d0e87(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+    Public Shared Function ReadSiteContent(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
         Dim result As New Dictionary(Of String, Integer)
         Try
             For Each list As List In SiteLists(context)
@@ -164,7 +164,7 @@ Namespace ApplicationHost
 
         ''' <summary>The site's role assignments as principal -> level: 0 a user given rights directly, else the group's
         ''' highest role: 1 read, 2 contribute or edit, 3 design or full control.</summary>
-        Public Function __na9f1ad0e20beaf42fa4d0e87(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+        Public Function ReadRoleAssignments(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
             Dim result As New Dictionary(Of String, Integer)
             Try
                 Dim assignments As RoleAssignmentCollection = context.Web.RoleAssignments

@@ -369,7 +369,7 @@ Public Class PermissionsForm
             _TaskListAssignObj.SetMarqueeStyle(False)
 
             Dim Tasklistassign As String = String.Empty
-            Dim TListDictionary = _AclReader.__na9f1ad0e20beaf42fa4d0e87(sourceContext, Tasklistassign)
+            Dim TListDictionary = _AclReader.ReadRoleAssignments(sourceContext, Tasklistassign)
             ' The call reports failure through Tasklistassign. Only empty text lets results be
             ' collected; any text is logged with the site URL instead.
             If String.IsNullOrEmpty(Tasklistassign) Then

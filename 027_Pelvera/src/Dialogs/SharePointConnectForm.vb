@@ -159,7 +159,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim GetListItemResults As Dictionary(Of String, Integer) = SiteContentReader.__na9f1ad0e20beaf42fa4d0e87(clientContext, errorDescription)
+            Dim GetListItemResults As Dictionary(Of String, Integer) = SiteContentReader.ReadSiteContent(clientContext, errorDescription)
 
             If String.IsNullOrEmpty(errorDescription) Then
 
