@@ -112,7 +112,7 @@ Friend NotInheritable Class SiteContentReader
     End Function
 
     ''' <summary>The folders (0) and files (1) of the site's visible libraries.</summary>
-    Public Shared Function __n59a020b73c32bad37074e848(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+    Public Shared Function ReadLibraryContent(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
         Dim result As New Dictionary(Of String, Integer)
         Try
             For Each list As List In SiteLists(context)
@@ -194,7 +194,7 @@ Namespace ApplicationHost
         End Function
 
         ''' <summary>The site's users (0) and groups (1).</summary>
-        Public Function __n59a020b73c32bad37074e848(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+        Public Function ReadPrincipals(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
             Dim result As New Dictionary(Of String, Integer)
             Try
                 Dim users As UserCollection = context.Web.SiteUsers

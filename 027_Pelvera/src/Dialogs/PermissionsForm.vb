@@ -413,7 +413,7 @@ Public Class PermissionsForm
         Try
             _TaskListAssignObj.SetMarqueeStyle(False)
             Dim Tasklistassign As String = String.Empty
-            Dim TListDictionary = _AclReader.__n59a020b73c32bad37074e848(sourceContext, Tasklistassign)
+            Dim TListDictionary = _AclReader.ReadPrincipals(sourceContext, Tasklistassign)
 
             If String.IsNullOrEmpty(Tasklistassign) Then
                 _index = 0

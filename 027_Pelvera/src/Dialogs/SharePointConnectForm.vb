@@ -216,7 +216,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim getfolderResultsummary As Dictionary(Of String, Integer) = SiteContentReader.__n59a020b73c32bad37074e848(clientContext, errorDescription)
+            Dim getfolderResultsummary As Dictionary(Of String, Integer) = SiteContentReader.ReadLibraryContent(clientContext, errorDescription)
             If String.IsNullOrEmpty(errorDescription) Then
 
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
