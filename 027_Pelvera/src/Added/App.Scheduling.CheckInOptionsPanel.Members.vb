@@ -3,7 +3,7 @@
 ' member as its built twin (Wizard/Pages/DocumentStatusPage) reads the same options:
 ' - GetFileOptions = the task's file options (010's FileOptions; FileOptionsAccessor: GetDocumentStatus / SetDocumentStatus = DocumentStatus read /
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
-' - the lock of the status choice (__nb1107989d6d49927846a8402) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
+' - the lock of the status choice (IsReImport) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
 '   and GetSite().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
 ' - the panel's own MarkChanged = IsDirty.
 Namespace App.Scheduling
@@ -45,10 +45,6 @@ Namespace App2
 
         Public Function GetFileOptions() As App.Scheduling.FileOptionsAccessor
             Return New App.Scheduling.FileOptionsAccessor(FileOptions)
-        End Function
-
-        Public Function __nb1107989d6d49927846a8402() As Boolean
-            Return IsTaskReimport
         End Function
 
         Public Function PF7lmZ() As String Implements Contracts.ITaskNameSource.PF7lmZ

@@ -33,7 +33,7 @@ Friend Class CheckInOptionsPanel
             End If
             ' When this flag is set, both status options are locked and the loaded status cannot
             ' be changed.
-            If taskSettings.__nb1107989d6d49927846a8402() Then
+            If taskSettings.IsReImport() Then
                 CheckOutDocumentOption.Enabled = False
                 CheckInDocumentOption.Enabled = False
             End If
