@@ -39,7 +39,7 @@ Namespace Dialogs
         End Function
 
         <Extension()>
-        Public Function __n9ebc962ef89a3d498e5b5697(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As String
+        Public Function GetUrl(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As String
             Return site.URL
         End Function
 

@@ -995,7 +995,7 @@ Public Class FileBrowserForm
 
 
             RemoteTree.SetConnection(connection)
-            RemoteTree.SetRootUrl(dataService.GetSite.__n9ebc962ef89a3d498e5b5697.Trim)
+            RemoteTree.SetRootUrl(dataService.GetSite.GetUrl.Trim)
             RemoteTree.JCBgP()
             RemoteTree.Select()
             ExpandRemoteRoot(RemoteTree)

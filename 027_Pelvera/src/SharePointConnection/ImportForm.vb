@@ -963,7 +963,7 @@ Public Class ImportForm
         Try
             DestinationTreeView.SetConnection(_web.RequestManager)
             ' TrimEnd removes every trailing slash, so ".../site//" becomes ".../site".
-            DestinationTreeView.SetRootUrl(_taskSettings.GetSite().__n9ebc962ef89a3d498e5b5697().Trim().TrimEnd("/"c))
+            DestinationTreeView.SetRootUrl(_taskSettings.GetSite().GetUrl().Trim().TrimEnd("/"c))
             DestinationTreeView.JCBgP()
             DestinationTreeView.Select()
             Expand_Top_Node(DestinationTreeView)
