@@ -137,7 +137,7 @@ Namespace App.Credentials
         End Function
 
         <Extension()>
-        Friend Sub __n05a32c7c0e3001047d17dadf(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal location As String)
+        Friend Sub SetUrl(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal location As String)
             site.URL = location
         End Sub
 

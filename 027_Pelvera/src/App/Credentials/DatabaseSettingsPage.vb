@@ -59,7 +59,7 @@ Partial Friend Class DatabaseSettingsPage
         MyBase.Update()
         ' This runs for both choices. Every change handler clears this Tag, so a changed choice
         ' passes Nothing until the Tag is set again.
-        settings.GetSite().__n05a32c7c0e3001047d17dadf(CStr(Me.locationTextBox.Tag))
+        settings.GetSite().SetUrl(CStr(Me.locationTextBox.Tag))
 
         If (useDefaultRadioButton.Checked = True) Then
 
