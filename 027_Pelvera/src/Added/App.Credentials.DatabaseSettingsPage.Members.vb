@@ -147,7 +147,7 @@ Namespace App.Credentials
         End Sub
 
         <Extension()>
-        Friend Sub __n719686ca45beaa95579293fc(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal profileName As String)
+        Friend Sub SetDomainUserName(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal profileName As String)
             site.DomainUserName = profileName
         End Sub
 

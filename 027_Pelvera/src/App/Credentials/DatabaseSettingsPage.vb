@@ -64,13 +64,13 @@ Partial Friend Class DatabaseSettingsPage
         If (useDefaultRadioButton.Checked = True) Then
 
             settings.GetSite().SetUseDefaultAccount(True)
-            settings.GetSite().__n719686ca45beaa95579293fc(String.Empty)
+            settings.GetSite().SetDomainUserName(String.Empty)
             settings.GetSite().__na82d5fee241cf9494a939147(False)
 
         Else
 
             settings.GetSite().SetUseDefaultAccount(False)
-            settings.GetSite().__n719686ca45beaa95579293fc(Trim(ProfileComboBox.Text))
+            settings.GetSite().SetDomainUserName(Trim(ProfileComboBox.Text))
 
             Dim dbName As String = Trim(ProfileComboBox.Text)
 
