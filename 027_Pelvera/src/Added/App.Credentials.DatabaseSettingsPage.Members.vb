@@ -152,7 +152,7 @@ Namespace App.Credentials
         End Sub
 
         <Extension()>
-        Friend Sub __na82d5fee241cf9494a939147(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal isProtected As Boolean)
+        Friend Sub SetSaveCredentials(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal isProtected As Boolean)
             site.SaveCredentials = isProtected
         End Sub
 

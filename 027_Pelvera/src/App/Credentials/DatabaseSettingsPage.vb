@@ -65,7 +65,7 @@ Partial Friend Class DatabaseSettingsPage
 
             settings.GetSite().SetUseDefaultAccount(True)
             settings.GetSite().SetDomainUserName(String.Empty)
-            settings.GetSite().__na82d5fee241cf9494a939147(False)
+            settings.GetSite().SetSaveCredentials(False)
 
         Else
 
@@ -78,7 +78,7 @@ Partial Friend Class DatabaseSettingsPage
 
             If (ProtectCheckBox.Checked = True) Then
 
-                settings.GetSite().__na82d5fee241cf9494a939147(True)
+                settings.GetSite().SetSaveCredentials(True)
 
                 If ApplicationHost.ProfileStore.ProfileExists(dbName) = True Then
 
@@ -104,7 +104,7 @@ Partial Friend Class DatabaseSettingsPage
 
             Else
 
-                settings.GetSite().__na82d5fee241cf9494a939147(False)
+                settings.GetSite().SetSaveCredentials(False)
 
             End If
 
