@@ -34,7 +34,7 @@ Namespace Dialogs
     Friend Module FileBrowserFormNames
 
         <Extension()>
-        Public Function __ne90779729c086af126f91273(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As Pelvera.SharePoint.Remoting.RequestManagement.StsProvider
+        Public Function GetProvider(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As Pelvera.SharePoint.Remoting.RequestManagement.StsProvider
             Return site.Provider
         End Function
 
