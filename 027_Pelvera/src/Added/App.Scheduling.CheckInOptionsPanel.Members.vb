@@ -4,7 +4,7 @@
 ' - GetFileOptions = the task's file options (010's FileOptions; FileOptionsAccessor: GetDocumentStatus / SetDocumentStatus = DocumentStatus read /
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
 ' - the lock of the status choice (IsReImport) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
-'   and GetSite().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
+'   and GetSite().GetDomainUserName = the site account's user (the two macro fields the twin offers);
 ' - the panel's own MarkChanged = IsDirty.
 Namespace App.Scheduling
 
@@ -57,7 +57,7 @@ Namespace App2
     End Class
 
     Partial Public Class SiteAccount
-        Public Function __n563a59666f82c071646c05a1() As String
+        Public Function GetDomainUserName() As String
             Return _site.DomainUserName
         End Function
     End Class

@@ -71,8 +71,8 @@ Friend Class CheckInOptionsPanel
         Dim macroItems As Dictionary(Of String, String)
         Try
             macroItems = New Dictionary(Of String, String)
-            If Not String.IsNullOrEmpty(Me.taskSettings.GetSite().__n563a59666f82c071646c05a1()) Then
-                macroItems.Add(TaskWizard.ResourceStrings.glu(), Me.taskSettings.GetSite().__n563a59666f82c071646c05a1())
+            If Not String.IsNullOrEmpty(Me.taskSettings.GetSite().GetDomainUserName()) Then
+                macroItems.Add(TaskWizard.ResourceStrings.glu(), Me.taskSettings.GetSite().GetDomainUserName())
             Else
                 ' Falls back to My.User.Name when the task has no value for this field.
                 macroItems.Add(TaskWizard.ResourceStrings.glu(), My.User.Name)
