@@ -55,7 +55,7 @@ Namespace ApplicationHost
         End Function
 
         ''' <summary>True when the path is shared on the server; the share's status text comes back in output.</summary>
-        Public Function __nb0ef3b94f829c555e5a62b5f(ByVal path As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Boolean
+        Public Function IsPathShared(ByVal path As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Boolean
             Return IsShared(path, share, credential, output)
         End Function
 

@@ -270,7 +270,7 @@ Public Class ShareSelectionForm
         Dim itemUsername As String = String.Empty
         Dim realsharepath As String = String.Empty
         itemUsername = permissionReader.__n5e33e90739f22b671128e395(filepath)
-        Dim issucess As Boolean = permissionReader.__nb0ef3b94f829c555e5a62b5f(filepath, itemUsername, Me.credential, realsharepath)
+        Dim issucess As Boolean = permissionReader.IsPathShared(filepath, itemUsername, Me.credential, realsharepath)
         Try
             If IsShared = 1 Then
                 For Each rule As System.Security.AccessControl.FileSystemAccessRule In permissionReader.GetAccessRules(filepath)
@@ -283,7 +283,7 @@ Public Class ShareSelectionForm
                         Me.Owners.Add(NTFSUsername)
                     End If
                 Next
-                ' Share names are read only when __nb0ef3b94f829c555e5a62b5f returned True.
+                ' Share names are read only when IsPathShared returned True.
                 ' Otherwise mode 1 yields NTFS owners alone.
                 If issucess Then
                     Dim shareUsername As String = String.Empty
