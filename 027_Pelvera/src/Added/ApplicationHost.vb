@@ -50,7 +50,7 @@ Namespace ApplicationHost
         Inherits DocumentTools.FileRightsReader
 
         ''' <summary>The server of a UNC path (this machine for a local path).</summary>
-        Public Function __n5e33e90739f22b671128e395(ByVal path As String) As String
+        Public Function ResolveServerName(ByVal path As String) As String
             Return GetServerName(path)
         End Function
 

@@ -269,7 +269,7 @@ Public Class ShareSelectionForm
     Private Sub ReadItemPermissions(ByVal filepath As String, ByVal IsShared As Integer)
         Dim itemUsername As String = String.Empty
         Dim realsharepath As String = String.Empty
-        itemUsername = permissionReader.__n5e33e90739f22b671128e395(filepath)
+        itemUsername = permissionReader.ResolveServerName(filepath)
         Dim issucess As Boolean = permissionReader.IsPathShared(filepath, itemUsername, Me.credential, realsharepath)
         Try
             If IsShared = 1 Then
