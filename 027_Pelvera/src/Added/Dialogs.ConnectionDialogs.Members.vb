@@ -285,7 +285,7 @@ Namespace SourceModels
         End Function
 
         ''' <summary>The target list's place: its web and its name.</summary>
-        Public Function __n37dc7b5b11110b0ea2442205() As ContextLocation
+        Public Function GetLocation() As ContextLocation
             Return New ContextLocation(_targetAddress)
         End Function
 

@@ -198,8 +198,8 @@ Public Class PermissionsForm
                     If SPOProcessInfo = Strings2.dno() Then
                         SPOFolderName = spobjectinfo.GetImportItems().JVNoH()
                     Else
-                        SPOFolderName = spobjectinfo.__n37dc7b5b11110b0ea2442205().GetWebUrl()
-                        SPOFolderPath = spobjectinfo.__n37dc7b5b11110b0ea2442205().RbGxkZ()
+                        SPOFolderName = spobjectinfo.GetLocation().GetWebUrl()
+                        SPOFolderPath = spobjectinfo.GetLocation().RbGxkZ()
                     End If
                     ' Folder and library requests read report rows and fan out per row. List and
                     ' item requests go through SharePoint.
