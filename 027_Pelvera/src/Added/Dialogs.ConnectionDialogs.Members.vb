@@ -225,7 +225,7 @@ Namespace ReportData
         Private _table As New DataTable()
 
         ''' <summary>Reads the list; False when it can't be read. withFolders: folder items are rows too.</summary>
-        Public Function __n2f38affb71f54931d61dea9e(ByVal siteUrl As String, ByVal listName As String, ByVal withFolders As Boolean) As Boolean
+        Public Function ReadList(ByVal siteUrl As String, ByVal listName As String, ByVal withFolders As Boolean) As Boolean
             Try
                 Using context As New ClientContext(siteUrl)
                     Dim list As List = context.Web.Lists.GetByTitle(listName)

@@ -283,7 +283,7 @@ Public Class PermissionsForm
                 Dim ListName = e.nDYHUZ()(1).ToString()
                 Try
                     Dim TargetList As New ReportTableReader
-                    If TargetList.__n2f38affb71f54931d61dea9e(SiteURL, ListName, False) Then
+                    If TargetList.ReadList(SiteURL, ListName, False) Then
                         ' When the column is present, each row's value is resolved through a
                         ' client connection. Otherwise the first column of each row is taken as a
                         ' principal name as is.
@@ -337,7 +337,7 @@ Public Class PermissionsForm
                 Dim LibName = e.nDYHUZ()(1).ToString()
                 Try
                     Dim TargetList As New ReportTableReader
-                    If TargetList.__n2f38affb71f54931d61dea9e(SiteURL, LibName, False) Then
+                    If TargetList.ReadList(SiteURL, LibName, False) Then
                         If TargetList.GetTable().Columns.Contains(Strings2.cxl()) Then
                             For Each TaskListRow As DataRow In TargetList.GetTable().Rows
                                 If _AssignFolderPermission Then

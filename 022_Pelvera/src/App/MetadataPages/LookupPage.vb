@@ -559,7 +559,7 @@ Partial Public Class LookupPage
             Try
                 taskRunner.__na8681e1addc28b345904a4d2(MessageText.bli())
                 taskRunner.SetMarqueeStyle(True)
-                lookupSucceeded = taskSettings.Lookup.__n2f38affb71f54931d61dea9e(FilePathBox.Text.ToLower(), SheetBox.Text.ToString(), rowCount)
+                lookupSucceeded = taskSettings.Lookup.ReadList(FilePathBox.Text.ToLower(), SheetBox.Text.ToString(), rowCount)
             Catch ex As Exception
                 lookupSucceeded = False
                 ' The message is shown by LoadLookupData after the task, not raised from here.
