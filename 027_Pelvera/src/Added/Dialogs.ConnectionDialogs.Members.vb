@@ -473,7 +473,7 @@ Namespace DestinationTrees
         End Sub
 
         ''' <summary>The enumeration level by the other version's number (its designer's 256: a library).</summary>
-        Public Shadows Sub __n28037c1f7176de1941f676c2(ByVal value As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType)
+        Public Shadows Sub SetEnumerationLevel(ByVal value As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType)
             EnumerationLevel = RemoteTreeNodeTypes.FromNumber(CInt(value))
         End Sub
     End Class

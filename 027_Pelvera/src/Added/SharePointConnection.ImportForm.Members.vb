@@ -147,7 +147,7 @@ Namespace DestinationTrees
         Public Sub __n5b3bc4ff08242e682b03ace2(ByVal value As Boolean)
             EnableFolderCaching = value
         End Sub
-        Public Sub __n28037c1f7176de1941f676c2(ByVal value As SPTreeNodeType)
+        Public Sub SetEnumerationLevel(ByVal value As SPTreeNodeType)
             EnumerationLevel = value
         End Sub
         Public Sub FzLDM(ByVal value As Boolean)

@@ -568,7 +568,7 @@ Partial Class FileBrowserForm
         '
         Me.RemoteTree.Dock = System.Windows.Forms.DockStyle.Left
         Me.RemoteTree.__n5b3bc4ff08242e682b03ace2(False)
-        Me.RemoteTree.__n28037c1f7176de1941f676c2(CType(256, Pelvera.SharePoint.Remoting.UI.SPTreeNodeType))
+        Me.RemoteTree.SetEnumerationLevel(CType(256, Pelvera.SharePoint.Remoting.UI.SPTreeNodeType))
         Me.RemoteTree.HideSelection = False
         Me.RemoteTree.ImageIndex = 0
         Me.RemoteTree.FzLDM(True)

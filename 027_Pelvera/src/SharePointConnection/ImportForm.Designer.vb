@@ -553,7 +553,7 @@ Partial Class ImportForm
         '
         Me.DestinationTreeView.Dock = System.Windows.Forms.DockStyle.Left
         Me.DestinationTreeView.__n5b3bc4ff08242e682b03ace2(False)
-        Me.DestinationTreeView.__n28037c1f7176de1941f676c2(Pelvera.SharePoint.Remoting.UI.SPTreeNodeType.Library)
+        Me.DestinationTreeView.SetEnumerationLevel(Pelvera.SharePoint.Remoting.UI.SPTreeNodeType.Library)
         Me.DestinationTreeView.HideSelection = False
         Me.DestinationTreeView.ImageIndex = 0
         Me.DestinationTreeView.FzLDM(True)
