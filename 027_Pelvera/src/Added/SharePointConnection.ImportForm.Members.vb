@@ -144,7 +144,7 @@ Namespace DestinationTrees
             Load()
         End Sub
 
-        Public Sub __n5b3bc4ff08242e682b03ace2(ByVal value As Boolean)
+        Public Sub SetEnableFolderCaching(ByVal value As Boolean)
             EnableFolderCaching = value
         End Sub
         Public Sub SetEnumerationLevel(ByVal value As SPTreeNodeType)

@@ -567,7 +567,7 @@ Partial Class FileBrowserForm
         'RemoteTree
         '
         Me.RemoteTree.Dock = System.Windows.Forms.DockStyle.Left
-        Me.RemoteTree.__n5b3bc4ff08242e682b03ace2(False)
+        Me.RemoteTree.SetEnableFolderCaching(False)
         Me.RemoteTree.SetEnumerationLevel(CType(256, Pelvera.SharePoint.Remoting.UI.SPTreeNodeType))
         Me.RemoteTree.HideSelection = False
         Me.RemoteTree.ImageIndex = 0

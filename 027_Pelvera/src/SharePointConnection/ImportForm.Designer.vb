@@ -552,7 +552,7 @@ Partial Class ImportForm
         'DestinationTreeView
         '
         Me.DestinationTreeView.Dock = System.Windows.Forms.DockStyle.Left
-        Me.DestinationTreeView.__n5b3bc4ff08242e682b03ace2(False)
+        Me.DestinationTreeView.SetEnableFolderCaching(False)
         Me.DestinationTreeView.SetEnumerationLevel(Pelvera.SharePoint.Remoting.UI.SPTreeNodeType.Library)
         Me.DestinationTreeView.HideSelection = False
         Me.DestinationTreeView.ImageIndex = 0
