@@ -156,7 +156,7 @@ Namespace DestinationTrees
         Public Sub RtmUD(ByVal value As Pelvera.SharePoint.Remoting.Search.Query)
             SearchQuery = value
         End Sub
-        Public Sub __n27e03bbd2377fa512d8f760a(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)
+        Public Sub SetSearchServiceType(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)
             SearchServiceType = value
         End Sub
         Public Sub __n7ab579353be6d561b54de78a(ByVal value As Boolean)

@@ -577,7 +577,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.SetConnection(Nothing)
         Me.RemoteTree.SetRootUrl(Nothing)
         Me.RemoteTree.RtmUD(Nothing)
-        Me.RemoteTree.__n27e03bbd2377fa512d8f760a(CType(0, Pelvera.SharePoint.Remoting.Search.SearchServiceType))
+        Me.RemoteTree.SetSearchServiceType(CType(0, Pelvera.SharePoint.Remoting.Search.SearchServiceType))
         Me.RemoteTree.SelectedImageIndex = 0
         Me.RemoteTree.__n7ab579353be6d561b54de78a(True)
         Me.RemoteTree.ShowLines = False

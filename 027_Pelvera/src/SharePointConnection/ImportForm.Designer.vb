@@ -562,7 +562,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.SetConnection(Nothing)
         Me.DestinationTreeView.SetRootUrl(Nothing)
         Me.DestinationTreeView.RtmUD(Nothing)
-        Me.DestinationTreeView.__n27e03bbd2377fa512d8f760a(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)
+        Me.DestinationTreeView.SetSearchServiceType(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)
         Me.DestinationTreeView.SelectedImageIndex = 0
         Me.DestinationTreeView.__n7ab579353be6d561b54de78a(True)
         Me.DestinationTreeView.ShowLines = False
