@@ -159,7 +159,7 @@ Namespace DestinationTrees
         Public Sub SetSearchServiceType(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)
             SearchServiceType = value
         End Sub
-        Public Sub __n7ab579353be6d561b54de78a(ByVal value As Boolean)
+        Public Sub SetShowByTitle(ByVal value As Boolean)
             ShowByTitle = value
         End Sub
         Public Sub __n8c7fdb8f4a50d07b6c9a31e4(ByVal value As SPListView)

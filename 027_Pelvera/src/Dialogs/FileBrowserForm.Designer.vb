@@ -579,7 +579,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.RtmUD(Nothing)
         Me.RemoteTree.SetSearchServiceType(CType(0, Pelvera.SharePoint.Remoting.Search.SearchServiceType))
         Me.RemoteTree.SelectedImageIndex = 0
-        Me.RemoteTree.__n7ab579353be6d561b54de78a(True)
+        Me.RemoteTree.SetShowByTitle(True)
         Me.RemoteTree.ShowLines = False
         Me.RemoteTree.Size = New System.Drawing.Size(254, 269)
         Me.RemoteTree.Sorted = True

@@ -564,7 +564,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.RtmUD(Nothing)
         Me.DestinationTreeView.SetSearchServiceType(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)
         Me.DestinationTreeView.SelectedImageIndex = 0
-        Me.DestinationTreeView.__n7ab579353be6d561b54de78a(True)
+        Me.DestinationTreeView.SetShowByTitle(True)
         Me.DestinationTreeView.ShowLines = False
         Me.DestinationTreeView.Size = New System.Drawing.Size(254, 269)
         Me.DestinationTreeView.Sorted = True
