@@ -162,7 +162,7 @@ Namespace DestinationTrees
         Public Sub SetShowByTitle(ByVal value As Boolean)
             ShowByTitle = value
         End Sub
-        Public Sub __n8c7fdb8f4a50d07b6c9a31e4(ByVal value As SPListView)
+        Public Sub SetSubView(ByVal value As SPListView)
             SubView = value
         End Sub
         Public Sub SetUsePortalAreaHierarchy(ByVal value As Boolean)

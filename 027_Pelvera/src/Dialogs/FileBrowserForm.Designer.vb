@@ -583,7 +583,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.ShowLines = False
         Me.RemoteTree.Size = New System.Drawing.Size(254, 269)
         Me.RemoteTree.Sorted = True
-        Me.RemoteTree.__n8c7fdb8f4a50d07b6c9a31e4(Nothing)
+        Me.RemoteTree.SetSubView(Nothing)
         Me.RemoteTree.TabIndex = 1
         Me.RemoteTree.SetUsePortalAreaHierarchy(True)
         Me.RemoteTree.wEZHe(New System.Guid(Strings2.dek()))

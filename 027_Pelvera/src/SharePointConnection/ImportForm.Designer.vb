@@ -568,7 +568,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.ShowLines = False
         Me.DestinationTreeView.Size = New System.Drawing.Size(254, 269)
         Me.DestinationTreeView.Sorted = True
-        Me.DestinationTreeView.__n8c7fdb8f4a50d07b6c9a31e4(Nothing)
+        Me.DestinationTreeView.SetSubView(Nothing)
         Me.DestinationTreeView.TabIndex = 1
         Me.DestinationTreeView.SetUsePortalAreaHierarchy(True)
         Me.DestinationTreeView.wEZHe(New System.Guid(TaskWizard.UiText.gpc()))
