@@ -171,7 +171,7 @@ Namespace DestinationTrees
         Public Sub wEZHe(ByVal value As Guid)
             ViewID = value
         End Sub
-        Public Sub __n92d17b2c42917ee9d4c95b4a(ByVal value As Pelvera.SharePoint.Remoting.SPQuery)
+        Public Sub SetViewQuery(ByVal value As Pelvera.SharePoint.Remoting.SPQuery)
             ViewQuery = value
         End Sub
     End Class

@@ -587,7 +587,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.TabIndex = 1
         Me.RemoteTree.SetUsePortalAreaHierarchy(True)
         Me.RemoteTree.wEZHe(New System.Guid(Strings2.dek()))
-        Me.RemoteTree.__n92d17b2c42917ee9d4c95b4a(Nothing)
+        Me.RemoteTree.SetViewQuery(Nothing)
         '
         'MainPanel
         '

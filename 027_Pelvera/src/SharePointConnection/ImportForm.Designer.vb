@@ -572,7 +572,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.TabIndex = 1
         Me.DestinationTreeView.SetUsePortalAreaHierarchy(True)
         Me.DestinationTreeView.wEZHe(New System.Guid(TaskWizard.UiText.gpc()))
-        Me.DestinationTreeView.__n92d17b2c42917ee9d4c95b4a(Nothing)
+        Me.DestinationTreeView.SetViewQuery(Nothing)
         '
         'BackGroundPanel
         '
