@@ -16,7 +16,7 @@
 '   AddUser, GetStoredProfileNames = GetUserNames (016's profile store);
 ' - DataConnections.DatabaseConnection: Create(source, credentials) creates it,
 '   Open opens it: a source location that is no folder or file is refused (ApplicationException,
-'   the page's warning); Pelvera.DocKIT.Importing.FRXSASpaTOH = the source (its location). The page never sets its
+'   the page's warning); Pelvera.DocKIT.Importing.SourceLocation = the source (its location). The page never sets its
 '   source (its half that would is in no file), so a run is refused with that warning.
 Imports System.Runtime.CompilerServices
 
@@ -25,10 +25,10 @@ Namespace DataConnections
     Partial Public Class DatabaseConnection
         Implements IDisposable
 
-        Private _source As Pelvera.DocKIT.Importing.FRXSASpaTOH
+        Private _source As Pelvera.DocKIT.Importing.SourceLocation
         Private _credentials As Net.ICredentials
 
-        Public Shared Function Create(ByVal source As Pelvera.DocKIT.Importing.FRXSASpaTOH, ByVal credentials As Net.ICredentials) As DatabaseConnection
+        Public Shared Function Create(ByVal source As Pelvera.DocKIT.Importing.SourceLocation, ByVal credentials As Net.ICredentials) As DatabaseConnection
             Return New DatabaseConnection With {._source = source, ._credentials = credentials}
         End Function
 
@@ -57,7 +57,7 @@ End Namespace
 Namespace Pelvera.Dockit.Importing
 
     ''' <summary>An import's source location.</summary>
-    Public Class FRXSASpaTOH
+    Public Class SourceLocation
         Public Property Location As String = String.Empty
     End Class
 

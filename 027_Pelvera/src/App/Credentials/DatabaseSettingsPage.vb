@@ -180,7 +180,7 @@ Partial Friend Class DatabaseSettingsPage
 
     Dim connection As DataConnections.DatabaseConnection
 
-    Private importSource As Pelvera.DocKIT.Importing.FRXSASpaTOH
+    Private importSource As Pelvera.DocKIT.Importing.SourceLocation
     ''' <summary>
     ''' ApplicationException must be caught before Exception, or the general catch would take it and
     ''' no warning would be set.
