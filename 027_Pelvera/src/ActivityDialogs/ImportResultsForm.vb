@@ -220,7 +220,7 @@ Partial Public Class ImportResultsForm
     End Function
 
     ''' <summary>
-    ''' s comes from FileUtilities.EnumerateFiles, total from DirectoryCounter.IL1sN, and dcfileCount holds
+    ''' s comes from FileUtilities.EnumerateFiles, total from DirectoryCounter.ListDirectories, and dcfileCount holds
     ''' the byte count. Which of them are filled depends on the key from Getquery. All three are
     ''' reset to 0 first and again on any exception, so an unreadable path shows zeros instead of
     ''' ending the summary. Every walk recurses except for Ρ, which stays at the top level.
@@ -236,7 +236,7 @@ Partial Public Class ImportResultsForm
                         dcfileCount = FileUtilities.GetFileLength(Filter)
                     Else
                         s = FileUtilities.EnumerateFiles(Filter, SearchOption.AllDirectories, dcfileCount).Count
-                        total = DirectoryCounter.IL1sN(Filter, SearchOption.AllDirectories).Count
+                        total = DirectoryCounter.ListDirectories(Filter, SearchOption.AllDirectories).Count
                     End If
 
                 Case ResourceStrings.Ϋ()
@@ -252,7 +252,7 @@ Partial Public Class ImportResultsForm
 
                     dcfileCount = 0
                     s = 0
-                    total = DirectoryCounter.IL1sN(Filter, SearchOption.AllDirectories).Count
+                    total = DirectoryCounter.ListDirectories(Filter, SearchOption.AllDirectories).Count
 
                 Case ResourceStrings.Ρ()
 

@@ -327,7 +327,7 @@ Namespace FileSystemUtilities
         End Function
 
         Public Shared Function EnumerateDirectories(ByVal path As String, ByVal searchOption As SearchOption) As List(Of String)
-            Return IL1sN(path, searchOption)
+            Return ListDirectories(path, searchOption)
         End Function
 
         Public Shared Function IsHidden(ByVal path As String) As Boolean

@@ -42,7 +42,7 @@ Namespace FileSystemUtilities
         Private Sub New()
         End Sub
 
-        Public Shared Function IL1sN(ByVal path As String, ByVal searchOption As SearchOption) As List(Of String)
+        Public Shared Function ListDirectories(ByVal path As String, ByVal searchOption As SearchOption) As List(Of String)
             Return New List(Of String)(Directory.EnumerateDirectories(path, "*", searchOption))
         End Function
     End Class
