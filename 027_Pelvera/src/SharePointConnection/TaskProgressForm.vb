@@ -453,45 +453,45 @@ Namespace SharePointConnection
         ' Draw markers below Start and Stop
         Private Sub PaintStartStopControls(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel2.Paint
             ' All seven points lie within 0..40, so the shape fits the 42x42 marker panels.
-            Dim myFOints(6) As Point
-            myFOints(0) = New Point(0, 0)
-            myFOints(1) = New Point(15, 15)
-            myFOints(2) = New Point(15, 25)
-            myFOints(3) = New Point(0, 40)
-            myFOints(4) = New Point(25, 40)
-            myFOints(5) = New Point(40, 20)
-            myFOints(6) = New Point(25, 0)
+            Dim myPoints(6) As Point
+            myPoints(0) = New Point(0, 0)
+            myPoints(1) = New Point(15, 15)
+            myPoints(2) = New Point(15, 25)
+            myPoints(3) = New Point(0, 40)
+            myPoints(4) = New Point(25, 40)
+            myPoints(5) = New Point(40, 20)
+            myPoints(6) = New Point(25, 0)
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-            e.Graphics.FillPolygon(Brushes.LightGray, myFOints)
-            e.Graphics.DrawPolygon(Pens.Black, myFOints)
+            e.Graphics.FillPolygon(Brushes.LightGray, myPoints)
+            e.Graphics.DrawPolygon(Pens.Black, myPoints)
         End Sub
 
         Private Sub Panel3_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel3.Paint
-            Dim myFOints(6) As Point
-            myFOints(0) = New Point(0, 0)
-            myFOints(1) = New Point(15, 15)
-            myFOints(2) = New Point(15, 25)
-            myFOints(3) = New Point(0, 40)
-            myFOints(4) = New Point(25, 40)
-            myFOints(5) = New Point(40, 20)
-            myFOints(6) = New Point(25, 0)
+            Dim myPoints(6) As Point
+            myPoints(0) = New Point(0, 0)
+            myPoints(1) = New Point(15, 15)
+            myPoints(2) = New Point(15, 25)
+            myPoints(3) = New Point(0, 40)
+            myPoints(4) = New Point(25, 40)
+            myPoints(5) = New Point(40, 20)
+            myPoints(6) = New Point(25, 0)
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-            e.Graphics.FillPolygon(Brushes.LightGray, myFOints)
-            e.Graphics.DrawPolygon(Pens.Black, myFOints)
+            e.Graphics.FillPolygon(Brushes.LightGray, myPoints)
+            e.Graphics.DrawPolygon(Pens.Black, myPoints)
         End Sub
 
         Private Sub Panel30_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel30.Paint
-            Dim myFOints(6) As Point
-            myFOints(0) = New Point(0, 0)
-            myFOints(1) = New Point(15, 15)
-            myFOints(2) = New Point(15, 25)
-            myFOints(3) = New Point(0, 40)
-            myFOints(4) = New Point(25, 40)
-            myFOints(5) = New Point(40, 20)
-            myFOints(6) = New Point(25, 0)
+            Dim myPoints(6) As Point
+            myPoints(0) = New Point(0, 0)
+            myPoints(1) = New Point(15, 15)
+            myPoints(2) = New Point(15, 25)
+            myPoints(3) = New Point(0, 40)
+            myPoints(4) = New Point(25, 40)
+            myPoints(5) = New Point(40, 20)
+            myPoints(6) = New Point(25, 0)
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-            e.Graphics.FillPolygon(Brushes.LightGray, myFOints)
-            e.Graphics.DrawPolygon(Pens.Black, myFOints)
+            e.Graphics.FillPolygon(Brushes.LightGray, myPoints)
+            e.Graphics.DrawPolygon(Pens.Black, myPoints)
         End Sub
 
         Private Sub ContainerPanel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ContainerPanel.Paint
