@@ -104,8 +104,8 @@ Namespace ActivityExport
                                                     End Sub))
                         ' The final True separates the user load from the permission-level load
                         ' below, which passes False with the same definition type.
-                        Dim obj2rud As New ListViewLoader(destUsers.GetUrl(), destUsers.GetWebInfo().GetFamily(), DefinitionInfo.DefinitionType.[User], Me, DestinationUsersListView, True)
-                        targetSourceUser.ProcessRequest(RequestType.LoadUsers, obj2rud, True, "")
+                        Dim usersLoader As New ListViewLoader(destUsers.GetUrl(), destUsers.GetWebInfo().GetFamily(), DefinitionInfo.DefinitionType.[User], Me, DestinationUsersListView, True)
+                        targetSourceUser.ProcessRequest(RequestType.LoadUsers, usersLoader, True, "")
                     Catch ex As Exception
                         Dim errorDialog As New FirstErrorDialog()
                         errorDialog.Failure = ex
