@@ -150,7 +150,7 @@ Namespace DestinationTrees
         Public Sub SetEnumerationLevel(ByVal value As SPTreeNodeType)
             EnumerationLevel = value
         End Sub
-        Public Sub FzLDM(ByVal value As Boolean)
+        Public Sub SetLoadLibrariesOnly(ByVal value As Boolean)
             LoadLibrariesOnly = value
         End Sub
         Public Sub RtmUD(ByVal value As Pelvera.SharePoint.Remoting.Search.Query)

@@ -571,7 +571,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.SetEnumerationLevel(CType(256, Pelvera.SharePoint.Remoting.UI.SPTreeNodeType))
         Me.RemoteTree.HideSelection = False
         Me.RemoteTree.ImageIndex = 0
-        Me.RemoteTree.FzLDM(True)
+        Me.RemoteTree.SetLoadLibrariesOnly(True)
         Me.RemoteTree.Location = New System.Drawing.Point(0, 0)
         Me.RemoteTree.Name = Strings2.hlu()
         Me.RemoteTree.SetConnection(Nothing)

@@ -556,7 +556,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.SetEnumerationLevel(Pelvera.SharePoint.Remoting.UI.SPTreeNodeType.Library)
         Me.DestinationTreeView.HideSelection = False
         Me.DestinationTreeView.ImageIndex = 0
-        Me.DestinationTreeView.FzLDM(True)
+        Me.DestinationTreeView.SetLoadLibrariesOnly(True)
         Me.DestinationTreeView.Location = New System.Drawing.Point(0, 0)
         Me.DestinationTreeView.Name = TaskWizard.UiText.dkd()
         Me.DestinationTreeView.SetConnection(Nothing)
