@@ -1325,7 +1325,7 @@ Public Class ImportForm
     End Function
 
     Private Sub ClearProcessedMemoryLocations()
-        Dim drTbL As DataTable = Nothing
+        Dim itemsTable As DataTable = Nothing
         Dim rows As DataRowCollection = Nothing
         Dim itemCount As Integer = 0
         Dim total_Item As Integer = 0
@@ -1334,8 +1334,8 @@ Public Class ImportForm
         Try
             ' The deletes report no per-row progress, so the progress dialog shows a marquee.
             processStatusUpdater.MarqueeStyle = True
-            drTbL = _taskSettings.GetImportItems().gdxfbZ()
-            rows = drTbL.Rows
+            itemsTable = _taskSettings.GetImportItems().gdxfbZ()
+            rows = itemsTable.Rows
             docLibCount = rows.Count
             total_Item = docLibCount
 
@@ -1363,7 +1363,7 @@ Public Class ImportForm
         Finally
             AppEnvironmentHost.GridNativeHelper.LockWindowPainting(System.IntPtr.Zero)
             processStatusUpdater.MarqueeStyle = False
-            drTbL = Nothing
+            itemsTable = Nothing
         End Try
 
     End Sub
