@@ -154,7 +154,7 @@ Public Class ImportConnectionDialogsTests
             ' The tree's own connection (Shown) is refused; it is connected and its root expanded as LoadRemoteTree does.
             dialog.RemoteTree.SetConnection(manager)
             dialog.RemoteTree.SetRootUrl(SiteUrl)
-            dialog.RemoteTree.JCBgP()
+            dialog.RemoteTree.LoadTree()
             WaitFor(Function() dialog.RemoteTree.Nodes.Count > 0)
             dialog.RemoteTree.Nodes(0).Expand()
             WaitFor(Function() dialog.RemoteTree.Nodes(0).Nodes.Cast(Of TreeNode)().Any(Function(node) node.Text = "Shared Documents"))

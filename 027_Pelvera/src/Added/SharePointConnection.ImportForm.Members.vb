@@ -140,7 +140,7 @@ Namespace DestinationTrees
             RootUrl = siteUrl
         End Sub
 
-        Public Sub JCBgP()
+        Public Sub LoadTree()
             Load()
         End Sub
 

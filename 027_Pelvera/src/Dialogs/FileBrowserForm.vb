@@ -996,7 +996,7 @@ Public Class FileBrowserForm
 
             RemoteTree.SetConnection(connection)
             RemoteTree.SetRootUrl(dataService.GetSite.GetUrl.Trim)
-            RemoteTree.JCBgP()
+            RemoteTree.LoadTree()
             RemoteTree.Select()
             ExpandRemoteRoot(RemoteTree)
         Catch ex As Exception

@@ -964,7 +964,7 @@ Public Class ImportForm
             DestinationTreeView.SetConnection(_web.RequestManager)
             ' TrimEnd removes every trailing slash, so ".../site//" becomes ".../site".
             DestinationTreeView.SetRootUrl(_taskSettings.GetSite().GetUrl().Trim().TrimEnd("/"c))
-            DestinationTreeView.JCBgP()
+            DestinationTreeView.LoadTree()
             DestinationTreeView.Select()
             Expand_Top_Node(DestinationTreeView)
         Catch ex As Exception
