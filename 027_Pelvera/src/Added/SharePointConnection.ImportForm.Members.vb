@@ -153,7 +153,7 @@ Namespace DestinationTrees
         Public Sub SetLoadLibrariesOnly(ByVal value As Boolean)
             LoadLibrariesOnly = value
         End Sub
-        Public Sub RtmUD(ByVal value As Pelvera.SharePoint.Remoting.Search.Query)
+        Public Sub SetSearchQuery(ByVal value As Pelvera.SharePoint.Remoting.Search.Query)
             SearchQuery = value
         End Sub
         Public Sub SetSearchServiceType(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)

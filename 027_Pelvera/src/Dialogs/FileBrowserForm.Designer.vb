@@ -576,7 +576,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.Name = Strings2.hlu()
         Me.RemoteTree.SetConnection(Nothing)
         Me.RemoteTree.SetRootUrl(Nothing)
-        Me.RemoteTree.RtmUD(Nothing)
+        Me.RemoteTree.SetSearchQuery(Nothing)
         Me.RemoteTree.SetSearchServiceType(CType(0, Pelvera.SharePoint.Remoting.Search.SearchServiceType))
         Me.RemoteTree.SelectedImageIndex = 0
         Me.RemoteTree.SetShowByTitle(True)

@@ -561,7 +561,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.Name = TaskWizard.UiText.dkd()
         Me.DestinationTreeView.SetConnection(Nothing)
         Me.DestinationTreeView.SetRootUrl(Nothing)
-        Me.DestinationTreeView.RtmUD(Nothing)
+        Me.DestinationTreeView.SetSearchQuery(Nothing)
         Me.DestinationTreeView.SetSearchServiceType(Pelvera.SharePoint.Remoting.Search.SearchServiceType.MOSS)
         Me.DestinationTreeView.SelectedImageIndex = 0
         Me.DestinationTreeView.SetShowByTitle(True)
