@@ -168,7 +168,7 @@ Namespace DestinationTrees
         Public Sub SetUsePortalAreaHierarchy(ByVal value As Boolean)
             UsePortalAreaHierarchy = value
         End Sub
-        Public Sub wEZHe(ByVal value As Guid)
+        Public Sub SetViewId(ByVal value As Guid)
             ViewID = value
         End Sub
         Public Sub SetViewQuery(ByVal value As Pelvera.SharePoint.Remoting.SPQuery)

@@ -586,7 +586,7 @@ Partial Class FileBrowserForm
         Me.RemoteTree.SetSubView(Nothing)
         Me.RemoteTree.TabIndex = 1
         Me.RemoteTree.SetUsePortalAreaHierarchy(True)
-        Me.RemoteTree.wEZHe(New System.Guid(Strings2.dek()))
+        Me.RemoteTree.SetViewId(New System.Guid(Strings2.dek()))
         Me.RemoteTree.SetViewQuery(Nothing)
         '
         'MainPanel

@@ -571,7 +571,7 @@ Partial Class ImportForm
         Me.DestinationTreeView.SetSubView(Nothing)
         Me.DestinationTreeView.TabIndex = 1
         Me.DestinationTreeView.SetUsePortalAreaHierarchy(True)
-        Me.DestinationTreeView.wEZHe(New System.Guid(TaskWizard.UiText.gpc()))
+        Me.DestinationTreeView.SetViewId(New System.Guid(TaskWizard.UiText.gpc()))
         Me.DestinationTreeView.SetViewQuery(Nothing)
         '
         'BackGroundPanel
