@@ -10,10 +10,6 @@ Namespace Controls2
             Me.DrawMode = mode
         End Sub
 
-        Public Sub XVFYK(ByVal index As Integer)
-            Me.HighlightIndex = index
-        End Sub
-
         ''' <summary>The list's items.</summary>
         Public Sub Io5fw(ByVal source As Object)
             Me.DataSource = source

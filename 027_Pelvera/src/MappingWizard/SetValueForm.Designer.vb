@@ -123,7 +123,7 @@ Partial Class SetValueForm
         Me.GCBSource.MQZQi(System.Windows.Forms.DrawMode.OwnerDrawVariable)
         Me.GCBSource.FormattingEnabled = True
         Me.GCBSource.SetGroupMember("")
-        Me.GCBSource.XVFYK(0)
+        Me.GCBSource.SetIndex(0)
         Me.GCBSource.Location = New System.Drawing.Point(115, 16)
         Me.GCBSource.Name = Global.TaskWizard.ResourceStrings.emd()
         Me.GCBSource.Size = New System.Drawing.Size(197, 22)

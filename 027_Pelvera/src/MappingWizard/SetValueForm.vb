@@ -450,13 +450,13 @@ Partial Public Class SetValueForm
                         ' dialog does not reopen recursively.
                         RemoveHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                         GCBSource.SelectedItem = sModel
-                        GCBSource.XVFYK(GCBSource.Items.IndexOf(sModel))
+                        GCBSource.SetIndex(GCBSource.Items.IndexOf(sModel))
                         AddHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                     Else
                         RemoveHandler GCBSource.SelectedIndexChanged, AddressOf GCBSource_SelectedIndexChanged
                         If Not String.IsNullOrEmpty(selectedItem.Display) And Not String.Equals(selectedItem.Display, ResourceStrings.ejt(), StringComparison.InvariantCultureIgnoreCase) Then
                             GCBSource.SelectedItem = selectedItem
-                            GCBSource.XVFYK(GCBSource.Items.IndexOf(selectedItem))
+                            GCBSource.SetIndex(GCBSource.Items.IndexOf(selectedItem))
                         Else
                             GCBSource.SelectedItem = _measureCollection.Where(Function(z) z.Display = "" And z.Group = "").Select(Function(z) z).FirstOrDefault
                         End If
@@ -475,7 +475,7 @@ Partial Public Class SetValueForm
 
     Private Sub GCBSource_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As EventArgs) Handles GCBSource.SelectionChangeCommitted
         Dim cltCombo As Controls2.MappingComboBox = DirectCast(sender, Controls2.MappingComboBox)
-        cltCombo.XVFYK(cltCombo.SelectedIndex)
+        cltCombo.SetIndex(cltCombo.SelectedIndex)
     End Sub
 
     ''' <summary>
@@ -483,7 +483,7 @@ Partial Public Class SetValueForm
     ''' </summary>
     Private Sub GCBSource_TextChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles GCBSource.TextChanged
         Dim cltCombo As Controls2.MappingComboBox = DirectCast(sender, Controls2.MappingComboBox)
-        cltCombo.XVFYK(0)
+        cltCombo.SetIndex(0)
     End Sub
 
     Private Sub txtDestination_Click(ByVal sender As Object, ByVal e As EventArgs) Handles txtDestination.TextChanged
