@@ -9,11 +9,6 @@ Namespace Controls2
         Public Sub MQZQi(ByVal mode As DrawMode)
             Me.DrawMode = mode
         End Sub
-
-        ''' <summary>The list's items.</summary>
-        Public Sub Io5fw(ByVal source As Object)
-            Me.DataSource = source
-        End Sub
     End Class
 
 End Namespace

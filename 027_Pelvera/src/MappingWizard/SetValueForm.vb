@@ -198,7 +198,7 @@ Partial Public Class SetValueForm
             GCBSource.ValueMember = ResourceStrings.eju()
             GCBSource.DisplayMember = ResourceStrings.ebj()
             GCBSource.SetGroupMember(ResourceStrings.ejv())
-            GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
+            GCBSource.SetDataSource(New BindingSource(Me._measureCollection, String.Empty))
 
             If viewConfig IsNot Nothing Then
                 Me._fileMetaData = DirectCast(Me.viewConfig, MetadataMappingContracts.IColumnMappingHost).Source
@@ -308,7 +308,7 @@ Partial Public Class SetValueForm
                 GCBSource.ValueMember = ResourceStrings.eju()
                 GCBSource.DisplayMember = ResourceStrings.ebj()
                 GCBSource.SetGroupMember(ResourceStrings.ejv())
-                GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
+                GCBSource.SetDataSource(New BindingSource(Me._measureCollection, String.Empty))
 
                 Dim ds As ItemDescriptor = Me._measureCollection.Where(Function(x) x.Group = If(selectedGroup = ResourceStrings.ekh(), ResourceStrings.ejs(), selectedGroup) And x.Display = selectedDisplay) _
                                                         .Select(Function(y) y).FirstOrDefault
@@ -444,7 +444,7 @@ Partial Public Class SetValueForm
                         Me.GCBSource.ValueMember = ResourceStrings.eju()
                         Me.GCBSource.DisplayMember = ResourceStrings.ebj()
                         Me.GCBSource.SetGroupMember(ResourceStrings.ejv())
-                        Me.GCBSource.Io5fw(New BindingSource(Me._measureCollection, String.Empty))
+                        Me.GCBSource.SetDataSource(New BindingSource(Me._measureCollection, String.Empty))
 
                         ' The handler is detached while the selection is set from code, so the
                         ' dialog does not reopen recursively.
