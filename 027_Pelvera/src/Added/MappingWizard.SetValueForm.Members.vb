@@ -6,7 +6,7 @@ Namespace Controls2
     Public Class MappingComboBox
         Inherits Pelvera.DocKIT.Controls.GroupingCombobox
 
-        Public Sub MQZQi(ByVal mode As DrawMode)
+        Public Sub SetDrawMode(ByVal mode As DrawMode)
             Me.DrawMode = mode
         End Sub
     End Class

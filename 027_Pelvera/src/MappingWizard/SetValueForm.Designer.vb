@@ -120,7 +120,7 @@ Partial Class SetValueForm
         '
         'GCBSource
         '
-        Me.GCBSource.MQZQi(System.Windows.Forms.DrawMode.OwnerDrawVariable)
+        Me.GCBSource.SetDrawMode(System.Windows.Forms.DrawMode.OwnerDrawVariable)
         Me.GCBSource.FormattingEnabled = True
         Me.GCBSource.SetGroupMember("")
         Me.GCBSource.SetIndex(0)
