@@ -376,13 +376,6 @@ Namespace DataConnections
             Return New DatabaseConnection With {._web = New __n9571a7e38acef1757c493517.SiteDataResult(web), ._credentials = credentials}
         End Function
 
-        ''' <summary>The credentials of the site's connection.</summary>
-        Public ReadOnly Property hSw5eZ As ICredentials
-            Get
-                Return _credentials
-            End Get
-        End Property
-
         ''' <summary>Nothing is held: the web's lists are read again on each call.</summary>
         Public Sub xvePU()
         End Sub

@@ -991,7 +991,7 @@ Public Class FileBrowserForm
         ' Any failure here is only logged, leaving the remote tree unloaded.
         Try
             Dim connection As ConnectionTypes.ClientConnection = New ConnectionTypes.ClientConnection( _
-                    shareDirectory.hSw5eZ, ActivityExport.bs.ble, dataService.GetSite.GetProvider, Nothing)
+                    shareDirectory.Credentials, ActivityExport.bs.ble, dataService.GetSite.GetProvider, Nothing)
 
 
             RemoteTree.SetConnection(connection)
