@@ -320,7 +320,7 @@ Namespace SourceModels
         End Function
 
         ''' <summary>Removes an item (its source and destination) from the task's items.</summary>
-        Public Sub XiTT(ByVal sourcePath As String, ByVal destinationPath As String)
+        Public Sub RemoveItem(ByVal sourcePath As String, ByVal destinationPath As String)
             _context.Task.ItemsToImport.Remove(sourcePath, destinationPath)
         End Sub
     End Class

@@ -205,7 +205,7 @@ Namespace SharePointConnection
         End Function
 
         <Extension()>
-        Public Sub XiTT(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport, ByVal sourcePath As String, ByVal destinationPath As String)
+        Public Sub RemoveItem(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport, ByVal sourcePath As String, ByVal destinationPath As String)
             items.Remove(sourcePath, destinationPath)
         End Sub
 

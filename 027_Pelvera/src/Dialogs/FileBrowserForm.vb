@@ -323,7 +323,7 @@ Public Class FileBrowserForm
             ' Cells 2 and 3 are read by position: NameColumn and CommentColumn, in the order
             ' InitializeComponent adds the grid columns. Reordering the columns changes what is
             ' passed.
-            dataService.GetImportItems.XiTT(CStr(checkedRow.Cells.Item(2).Value), CStr(checkedRow.Cells.Item(3).Value))
+            dataService.GetImportItems.RemoveItem(CStr(checkedRow.Cells.Item(2).Value), CStr(checkedRow.Cells.Item(3).Value))
 
         Next
         UpdateSelectAllCheckBox()

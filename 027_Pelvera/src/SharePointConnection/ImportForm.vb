@@ -225,7 +225,7 @@ Public Class ImportForm
         ' the designer's column order, so reordering the grid's columns changes what is passed.
         ' The item is identified by its source and destination pair. MultiSelect is off, so there
         ' is at most one selected row.
-        _taskSettings.GetImportItems().XiTT(CType(ItemsToImportGrid.SelectedRows(0).Cells(2).Value, String), CType(ItemsToImportGrid.SelectedRows(0).Cells(3).Value, String))
+        _taskSettings.GetImportItems().RemoveItem(CType(ItemsToImportGrid.SelectedRows(0).Cells(2).Value, String), CType(ItemsToImportGrid.SelectedRows(0).Cells(3).Value, String))
     End Sub
 
     ''' <summary>
