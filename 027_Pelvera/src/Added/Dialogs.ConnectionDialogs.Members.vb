@@ -343,7 +343,7 @@ Namespace SourceModels
             Return _webUrl
         End Function
 
-        Public Function RbGxkZ() As String
+        Public Function GetListName() As String
             Return _listName
         End Function
     End Class

@@ -199,7 +199,7 @@ Public Class PermissionsForm
                         SPOFolderName = spobjectinfo.GetImportItems().JVNoH()
                     Else
                         SPOFolderName = spobjectinfo.GetLocation().GetWebUrl()
-                        SPOFolderPath = spobjectinfo.GetLocation().RbGxkZ()
+                        SPOFolderPath = spobjectinfo.GetLocation().GetListName()
                     End If
                     ' Folder and library requests read report rows and fan out per row. List and
                     ' item requests go through SharePoint.
