@@ -310,7 +310,7 @@ Namespace SourceModels
         End Sub
 
         ''' <summary>The target's name (a site's address where the target is a site).</summary>
-        Public Function JVNoH() As String
+        Public Function GetTargetName() As String
             Return _context.TargetName
         End Function
 

@@ -196,7 +196,7 @@ Public Class PermissionsForm
                     ' The stored value selects which accessor pair supplies the name and path. The
                     ' first branch leaves the path empty.
                     If SPOProcessInfo = Strings2.dno() Then
-                        SPOFolderName = spobjectinfo.GetImportItems().JVNoH()
+                        SPOFolderName = spobjectinfo.GetImportItems().GetTargetName()
                     Else
                         SPOFolderName = spobjectinfo.GetLocation().GetWebUrl()
                         SPOFolderPath = spobjectinfo.GetLocation().GetListName()
