@@ -200,7 +200,7 @@ Namespace SharePointConnection
         End Function
 
         <Extension()>
-        Public Function gdxfbZ(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport) As DataTable
+        Public Function GetContentTable(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport) As DataTable
             Return items.ContentTable
         End Function
 

@@ -84,10 +84,10 @@ Public Class ImportForm
         End If
         Cursor.Current = Cursors.WaitCursor
         ItemsToImportGrid.AutoGenerateColumns = False
-        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().gdxfbZ()
+        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().GetContentTable()
         ' The table is accepted when the dialog opens, so Cancel's RejectChanges rolls back to
         ' this state and not to an older one.
-        _taskSettings.GetImportItems().gdxfbZ().AcceptChanges()
+        _taskSettings.GetImportItems().GetContentTable().AcceptChanges()
         ' Rows are shown in ascending order of the order column (UiText.cyt()). The move buttons
         ' take the row above or below in this display order as the neighbour.
         ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
@@ -237,7 +237,7 @@ Public Class ImportForm
         ' The clear task unbinds the grid, so the table is bound and sorted again here.
         Cursor.Current = Cursors.WaitCursor
         ItemsToImportGrid.AutoGenerateColumns = False
-        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().gdxfbZ()
+        ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().GetContentTable()
         ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
         RefreshControlStates()
         Cursor.Current = Cursors.Default
@@ -368,7 +368,7 @@ Public Class ImportForm
             ItemsToImportGrid.AutoGenerateColumns = False
             ' The add task changes the import table, so the grid is rebound and re-sorted by the
             ' order column afterwards.
-            ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().gdxfbZ()
+            ItemsToImportGrid.DataSource = _taskSettings.GetImportItems().GetContentTable()
             ItemsToImportGrid.Sort(ItemsToImportGrid.Columns.Item(UiText.cyt()), System.ComponentModel.ListSortDirection.Ascending)
             RefreshControlStates()
             Cursor.Current = Cursors.Default
@@ -1203,7 +1203,7 @@ Public Class ImportForm
     Private Sub PopulateImages()
 
         Dim dr As DataRow
-        For Each dr In _taskSettings.GetImportItems().gdxfbZ().Rows
+        For Each dr In _taskSettings.GetImportItems().GetContentTable().Rows
             ' An existing directory uses the shared folder image unless its path, without trailing
             ' backslashes, ends with UiText.ded(). Everything else gets the shell icon for its
             ' path.
@@ -1334,7 +1334,7 @@ Public Class ImportForm
         Try
             ' The deletes report no per-row progress, so the progress dialog shows a marquee.
             processStatusUpdater.MarqueeStyle = True
-            itemsTable = _taskSettings.GetImportItems().gdxfbZ()
+            itemsTable = _taskSettings.GetImportItems().GetContentTable()
             rows = itemsTable.Rows
             docLibCount = rows.Count
             total_Item = docLibCount
@@ -1391,12 +1391,12 @@ Public Class ImportForm
             processStatusUpdater.OnProcessStatusUpdate(UiText.dfg())
             ' Accepting makes the current rows the new baseline, so a later RejectChanges reverts
             ' only edits made after this point.
-            _taskSettings.GetImportItems().gdxfbZ().AcceptChanges()
+            _taskSettings.GetImportItems().GetContentTable().AcceptChanges()
         ElseIf processName = UiText.dfh() Then
             processStatusUpdater.OnProcessStatusUpdate(UiText.dfi())
             ' Rejecting restores rows that Remove All marked Deleted. It also drops rows added
             ' since the last AcceptChanges and undoes order and folder-option edits.
-            _taskSettings.GetImportItems().gdxfbZ().RejectChanges()
+            _taskSettings.GetImportItems().GetContentTable().RejectChanges()
         End If
     End Sub
 
