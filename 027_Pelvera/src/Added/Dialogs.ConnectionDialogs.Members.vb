@@ -477,10 +477,10 @@ Namespace WizardViews
 
     Partial Public Class BackgroundTask
         ''' <summary>The named process starts (FileBrowserForm's name for it).</summary>
-        Public Event gIIbA(ByVal sender As Object, ByVal e As ProgressEventArgs)
+        Public Event ProcessStarted(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         Private Sub OnBrowserProcessStart(ByVal sender As Object, ByVal e As Pelvera.Windows.Application.UI.ProcessStartEventArgs) Handles MyBase.ProcessStart
-            RaiseEvent gIIbA(sender, New ProgressEventArgs(e.ProcessName, e.ProcessStartInfo))
+            RaiseEvent ProcessStarted(sender, New ProgressEventArgs(e.ProcessName, e.ProcessStartInfo))
         End Sub
     End Class
 

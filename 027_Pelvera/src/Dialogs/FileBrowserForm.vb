@@ -1359,7 +1359,7 @@ Public Class FileBrowserForm
     ''' The task name passed to RunTask picks the work: Ф loads a local node, cze runs aol, czf
     ''' clears the grid, czg accepts and czi rejects the pending changes in the bound table.
     ''' </summary>
-    Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.gIIbA
+    Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.ProcessStarted
         Dim taskName As String = e.jpY74
 
         Select Case taskName
@@ -1386,7 +1386,7 @@ Public Class FileBrowserForm
 
     Private Sub RunTask(ByVal node As TreeNode, ByVal taskName As String)
         ' Each task gets a new runner. Assigning the WithEvents field moves the Handles
-        ' taskRunner.gIIbA subscription to the new instance, so TaskRunner_Completed fires for it.
+        ' taskRunner.ProcessStarted subscription to the new instance, so TaskRunner_Completed fires for it.
         taskRunner = New WizardViews.BackgroundTask(True, CType(1, Pelvera.Windows.Application.UI.ProcessStartThreadUsage))
         Refresh()
         ' Refresh first, so the form repaints before the task starts.
