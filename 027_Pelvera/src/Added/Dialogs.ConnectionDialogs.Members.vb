@@ -377,7 +377,7 @@ Namespace DataConnections
         End Function
 
         ''' <summary>Nothing is held: the web's lists are read again on each call.</summary>
-        Public Sub xvePU()
+        Public Sub ResetCache()
         End Sub
 
         ''' <summary>The web's lists.</summary>
@@ -428,7 +428,7 @@ Namespace DataConnections
             _library = library
         End Sub
 
-        Public Sub xvePU()
+        Public Sub ResetCache()
         End Sub
 
         ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>

@@ -1026,7 +1026,7 @@ Public Class FileBrowserForm
         ' Children are cleared first, so a reload does not duplicate sites.
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
-            shareDirectory.xvePU()
+            shareDirectory.ResetCache()
             For Each site As DataConnections.SiteList In shareDirectory.GetLists
                 Try
                     If site.__n44743630dc4ac83e8f128480 = 1 AndAlso Not site.IsHidden Then
@@ -1058,7 +1058,7 @@ Public Class FileBrowserForm
 
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
-            folder.xvePU()
+            folder.ResetCache()
             Dim subFolders As System.Collections.ObjectModel.ReadOnlyCollection(Of DataConnections.LibraryFolder) = folder.GetSubFolders
             For Each subFolder As DataConnections.LibraryFolder In folder.GetSubFolders
                 Try
