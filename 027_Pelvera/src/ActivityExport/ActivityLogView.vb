@@ -11,7 +11,7 @@ Partial Class ActivityLogView
     Private Sub LoadActivityReport()
         Dim dgGridControl As DataGridView = Nothing
         Dim bolTaskHistoryData As Boolean = False
-        Dim objTaskHistory As __nc268780e9bb86b6a9e8ab3d8.ActivityDataStore
+        Dim objTaskHistory As ActivityStore.ActivityDataStore
         Dim strDatagridFilePath, strDataTableFilePath As String
         Try
 
@@ -22,7 +22,7 @@ Partial Class ActivityLogView
             ResetGrid(dgGridControl)
             ApplicationHost.GridPaintSuspender.SuspendPainting(dgGridControl)
             Try
-                objTaskHistory = New __nc268780e9bb86b6a9e8ab3d8.ActivityDataStore("", "", "", Nothing, True, False, "")
+                objTaskHistory = New ActivityStore.ActivityDataStore("", "", "", Nothing, True, False, "")
                 strDataTableFilePath = ActivityLogPath & Strings2.TaskScheduleHistoryFileName()
                 ' Only this file decides whether a report is built. If it is missing or fails to
                 ' load, the flag stays False and just the no-records row is shown.

@@ -1,4 +1,4 @@
-Imports __nc268780e9bb86b6a9e8ab3d8
+Imports ActivityStore
 Imports __nd696e69bc17857f94b8e2375
 Imports __n4370ac6811d367845a9fd8b9
 Imports TaskWizard
