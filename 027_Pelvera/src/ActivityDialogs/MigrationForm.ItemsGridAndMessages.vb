@@ -340,13 +340,13 @@ Partial Public Class MigrationForm
 
                 Case Else
 
-                    Dim dableX As Double
+                    Dim numberX As Double
                     Dim dableY As Double
 
-                    If (Double.TryParse(x_val, NumberStyles.Any, CultureInfo.CurrentCulture, dableX) And
+                    If (Double.TryParse(x_val, NumberStyles.Any, CultureInfo.CurrentCulture, numberX) And
                         Double.TryParse(y_val, NumberStyles.Any, CultureInfo.CurrentCulture, dableY)) Then
 
-                        return_value = Math.Sign(Math.Round(dableX - dableY))
+                        return_value = Math.Sign(Math.Round(numberX - dableY))
                     Else
 
                         ' If either value is not numeric, both are compared as text.
