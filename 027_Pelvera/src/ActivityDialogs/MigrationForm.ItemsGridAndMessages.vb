@@ -341,12 +341,12 @@ Partial Public Class MigrationForm
                 Case Else
 
                     Dim numberX As Double
-                    Dim dableY As Double
+                    Dim numberY As Double
 
                     If (Double.TryParse(x_val, NumberStyles.Any, CultureInfo.CurrentCulture, numberX) And
-                        Double.TryParse(y_val, NumberStyles.Any, CultureInfo.CurrentCulture, dableY)) Then
+                        Double.TryParse(y_val, NumberStyles.Any, CultureInfo.CurrentCulture, numberY)) Then
 
-                        return_value = Math.Sign(Math.Round(numberX - dableY))
+                        return_value = Math.Sign(Math.Round(numberX - numberY))
                     Else
 
                         ' If either value is not numeric, both are compared as text.
