@@ -67,7 +67,7 @@ Namespace Dialogs
             Public hIcon As IntPtr
             Public iIcon As Integer
             Public dwAttributes As UInteger
-            Public aoy As String
+            Public szDisplayName As String
             Public aoz As String
         End Structure
 

@@ -1121,7 +1121,7 @@ Public Class FileBrowserForm
         Dim typeName As String = Strings2.czt
         Try
             ' The string fields are sized before the call; the type name comes back in aoz.
-            info.aoy = New String(ChrW(0), 260)
+            info.szDisplayName = New String(ChrW(0), 260)
             info.aoz = New String(ChrW(0), 80)
 
             result = ane(filePath, 128, info, Len(info), 17424)
