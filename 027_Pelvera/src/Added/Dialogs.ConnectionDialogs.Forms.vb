@@ -68,7 +68,7 @@ Namespace Dialogs
             Public iIcon As Integer
             Public dwAttributes As UInteger
             Public szDisplayName As String
-            Public aoz As String
+            Public szTypeName As String
         End Structure
 
         ''' <summary>The shell's file information without the shell: the icon of the file's type (&amp;H100 asked), else
@@ -77,7 +77,7 @@ Namespace Dialogs
             If (flags And &H100) <> 0 Then
                 info.hIcon = ShellFileTypes.TypeIcon(path).Handle
             End If
-            info.aoz = ShellFileTypes.TypeName(path)
+            info.szTypeName = ShellFileTypes.TypeName(path)
             Return 1
         End Function
 

@@ -1120,12 +1120,12 @@ Public Class FileBrowserForm
         Dim info As FileIconInfo = Nothing
         Dim typeName As String = Strings2.czt
         Try
-            ' The string fields are sized before the call; the type name comes back in aoz.
+            ' The string fields are sized before the call; the type name comes back in szTypeName.
             info.szDisplayName = New String(ChrW(0), 260)
-            info.aoz = New String(ChrW(0), 80)
+            info.szTypeName = New String(ChrW(0), 80)
 
             result = ane(filePath, 128, info, Len(info), 17424)
-            typeName = info.aoz.ToString
+            typeName = info.szTypeName.ToString
         Catch ex As Exception
             typeName = Strings2.czt
             LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
