@@ -2,7 +2,7 @@
 ' the permission dialog FileBrowserForm opens from its grid (ActivityExport.aa), written from their calls:
 ' - SharePointConnectForm: its connection field and the handler of its runner's summaries (dot, dou);
 ' - FileBrowserForm: the connection it holds as ActivityExport.ProjectSettings (its site), the delegates its loaders invoke on the trees, the shell's file information (SHFILEINFO/
-'   SHGetFileInfo/DestroyIcon as ane/anf, without the shell: Mono has none – as ImportForm's), the Go work (aol: the
+'   SHGetFileInfo/DestroyIcon as ane/anf, without the shell: Mono has none – as ImportForm's), the Go work (AddImportingFolderstoGrid: the
 '   local selection added to the task's items with the remote node's address as destination, as ImportForm adds its
 '   selection), the task's site under the names it reads (provider, URL);
 ' - ActivityExport.aa: an item's permission (five levels, gkb none … gkf, and whether it inherits its parent's), the
@@ -88,7 +88,7 @@ Namespace Dialogs
 
         ''' <summary>Go: the local selection (the list's selected items, else the tree's selected folder) is added to the
         ''' task's items with the remote node's address as destination, in the library that holds it.</summary>
-        Private Sub aol()
+        Private Sub AddImportingFolderstoGrid()
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() NameTextBox.Text.Trim())))
             Dim valid As Boolean = CBool(Me.Invoke(New ResultDelegate(Of Boolean)(Function() ValidateRemoteUrl(destinationPath))))
             If Not valid Then Return

@@ -1356,7 +1356,7 @@ Public Class FileBrowserForm
     End Sub
 
     ''' <summary>
-    ''' The task name passed to RunTask picks the work: Ф loads a local node, cze runs aol, czf
+    ''' The task name passed to RunTask picks the work: Ф loads a local node, cze runs AddImportingFolderstoGrid, czf
     ''' clears the grid, czg accepts and czi rejects the pending changes in the bound table.
     ''' </summary>
     Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.ProcessStarted
@@ -1368,7 +1368,7 @@ Public Class FileBrowserForm
             Case Strings2.љ
                 LoadRemoteNode(e.nDYHUZ)
             Case Strings2.cze
-                aol()
+                AddImportingFolderstoGrid()
             Case Strings2.czf
                 ClearGridRows()
             Case Strings2.czg
