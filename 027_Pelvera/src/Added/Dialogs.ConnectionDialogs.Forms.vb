@@ -1,11 +1,11 @@
 ' The connection dialogs' own members that no file holds (Dialogs/SharePointConnectForm, Dialogs/FileBrowserForm) and
-' the permission dialog FileBrowserForm opens from its grid (ActivityExport.aa), written from their calls:
+' the permission dialog FileBrowserForm opens from its grid (ActivityExport.ItemPermissionForm), written from their calls:
 ' - SharePointConnectForm: its connection field and the handler of its runner's summaries (dot, dou);
 ' - FileBrowserForm: the connection it holds as ActivityExport.ProjectSettings (its site), the delegates its loaders invoke on the trees, the shell's file information (SHFILEINFO/
 '   SHGetFileInfo/DestroyIcon as ane/anf, without the shell: Mono has none – as ImportForm's), the Go work (AddImportingFolderstoGrid: the
 '   local selection added to the task's items with the remote node's address as destination, as ImportForm adds its
 '   selection), the task's site under the names it reads (provider, URL);
-' - ActivityExport.aa: an item's permission (five levels, gkb none … gkf, and whether it inherits its parent's), the
+' - ActivityExport.ItemPermissionForm: an item's permission (five levels, gkb none … gkf, and whether it inherits its parent's), the
 '   chosen level and inherit values back (gki, InheritValue).
 Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms
@@ -153,7 +153,7 @@ End Namespace
 Namespace ActivityExport
 
     ''' <summary>An item's permission: one of five levels and whether the item inherits its parent's permissions.</summary>
-    Public Class aa
+    Public Class ItemPermissionForm
         Inherits Form
 
         Friend ReadOnly gkb As New RadioButton()

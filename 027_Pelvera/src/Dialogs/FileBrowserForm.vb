@@ -1511,7 +1511,7 @@ Public Class FileBrowserForm
     End Sub
     Private Sub EditPermissions()
         Try
-            Dim permissionDialog As ActivityExport.aa
+            Dim permissionDialog As ActivityExport.ItemPermissionForm
             Dim inheritValue, permissionValue As String
             Dim row As System.Windows.Forms.DataGridViewRow
             permissionValue = Strings2.cqc
@@ -1524,11 +1524,11 @@ Public Class FileBrowserForm
             End If
 
             If String.Equals(permissionValue, Strings2.cyo, System.StringComparison.InvariantCultureIgnoreCase) Then
-                permissionDialog = New ActivityExport.aa(False)
+                permissionDialog = New ActivityExport.ItemPermissionForm(False)
                 permissionDialog.gkh.Checked = False
 
             Else
-                permissionDialog = New ActivityExport.aa
+                permissionDialog = New ActivityExport.ItemPermissionForm
                 If String.Equals(inheritValue, Strings2.cyp, System.StringComparison.InvariantCultureIgnoreCase) Then
                     permissionDialog.gkh.Checked = True
                 Else
