@@ -161,7 +161,7 @@ Namespace ActivityExport
         Friend ReadOnly gkd As New RadioButton()
         Friend ReadOnly gke As New RadioButton()
         Friend ReadOnly gkf As New RadioButton()
-        Friend ReadOnly gkh As New RadioButton()
+        Friend ReadOnly InheritButton As New RadioButton()
         Friend ReadOnly pL3gs As New RadioButton()
         Private ReadOnly _levelPanel As New FlowLayoutPanel()
         Private ReadOnly _inheritPanel As New FlowLayoutPanel()
@@ -188,11 +188,11 @@ Namespace ActivityExport
             gkb.Checked = True
             _inheritPanel.FlowDirection = FlowDirection.TopDown
             _inheritPanel.AutoSize = True
-            gkh.Text = Strings2.cyp()
-            gkh.AutoSize = True
+            InheritButton.Text = Strings2.cyp()
+            InheritButton.AutoSize = True
             pL3gs.Text = Strings2.cqc()
             pL3gs.AutoSize = True
-            _inheritPanel.Controls.Add(gkh)
+            _inheritPanel.Controls.Add(InheritButton)
             _inheritPanel.Controls.Add(pL3gs)
             Dim okButton As New Button() With {.Text = "OK", .DialogResult = DialogResult.OK}
             Dim cancel As New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
@@ -222,7 +222,7 @@ Namespace ActivityExport
         ''' <summary>The inherit value: cyp when the item inherits its parent's permissions, else empty.</summary>
         Public ReadOnly Property InheritValue As String
             Get
-                Return If(gkh.Checked, Strings2.cyp(), String.Empty)
+                Return If(InheritButton.Checked, Strings2.cyp(), String.Empty)
             End Get
         End Property
     End Class

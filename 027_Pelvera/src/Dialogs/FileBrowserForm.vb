@@ -1525,12 +1525,12 @@ Public Class FileBrowserForm
 
             If String.Equals(permissionValue, Strings2.cyo, System.StringComparison.InvariantCultureIgnoreCase) Then
                 permissionDialog = New ActivityExport.ItemPermissionForm(False)
-                permissionDialog.gkh.Checked = False
+                permissionDialog.InheritButton.Checked = False
 
             Else
                 permissionDialog = New ActivityExport.ItemPermissionForm
                 If String.Equals(inheritValue, Strings2.cyp, System.StringComparison.InvariantCultureIgnoreCase) Then
-                    permissionDialog.gkh.Checked = True
+                    permissionDialog.InheritButton.Checked = True
                 Else
                     permissionDialog.pL3gs.Checked = True
                 End If
@@ -1551,12 +1551,12 @@ Public Class FileBrowserForm
                 Case Else
                     permissionDialog.gkb.Checked = True
             End Select
-            ' This overrides the gkh state set above. Even for the cyo value, the box ends up
+            ' This overrides the InheritButton state set above. Even for the cyo value, the box ends up
             ' checked when inheritValue equals cyp.
             If String.Equals(inheritValue, Strings2.cyp, System.StringComparison.InvariantCultureIgnoreCase) Then
-                permissionDialog.gkh.Checked = True
+                permissionDialog.InheritButton.Checked = True
             Else
-                permissionDialog.gkh.Checked = False
+                permissionDialog.InheritButton.Checked = False
             End If
 
             If permissionDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
