@@ -162,7 +162,7 @@ Namespace ActivityExport
         Friend ReadOnly gke As New RadioButton()
         Friend ReadOnly gkf As New RadioButton()
         Friend ReadOnly InheritButton As New RadioButton()
-        Friend ReadOnly pL3gs As New RadioButton()
+        Friend ReadOnly NoInheritButton As New RadioButton()
         Private ReadOnly _levelPanel As New FlowLayoutPanel()
         Private ReadOnly _inheritPanel As New FlowLayoutPanel()
 
@@ -190,10 +190,10 @@ Namespace ActivityExport
             _inheritPanel.AutoSize = True
             InheritButton.Text = Strings2.cyp()
             InheritButton.AutoSize = True
-            pL3gs.Text = Strings2.cqc()
-            pL3gs.AutoSize = True
+            NoInheritButton.Text = Strings2.cqc()
+            NoInheritButton.AutoSize = True
             _inheritPanel.Controls.Add(InheritButton)
-            _inheritPanel.Controls.Add(pL3gs)
+            _inheritPanel.Controls.Add(NoInheritButton)
             Dim okButton As New Button() With {.Text = "OK", .DialogResult = DialogResult.OK}
             Dim cancel As New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
             Dim buttons As New FlowLayoutPanel() With {.AutoSize = True}

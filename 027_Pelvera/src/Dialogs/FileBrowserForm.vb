@@ -1532,7 +1532,7 @@ Public Class FileBrowserForm
                 If String.Equals(inheritValue, Strings2.cyp, System.StringComparison.InvariantCultureIgnoreCase) Then
                     permissionDialog.InheritButton.Checked = True
                 Else
-                    permissionDialog.pL3gs.Checked = True
+                    permissionDialog.NoInheritButton.Checked = True
                 End If
             End If
 
