@@ -6,7 +6,7 @@
 '   local selection added to the task's items with the remote node's address as destination, as ImportForm adds its
 '   selection), the task's site under the names it reads (provider, URL);
 ' - ActivityExport.ItemPermissionForm: an item's permission (five levels, gkb none … gkf, and whether it inherits its parent's), the
-'   chosen level and inherit values back (gki, InheritValue).
+'   chosen level and inherit values back (ChosenLevel, InheritValue).
 Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms
 Imports App.Wizard
@@ -209,7 +209,7 @@ Namespace ActivityExport
         End Sub
 
         ''' <summary>The chosen level (the value FileBrowserForm compares its grid's permission cell with).</summary>
-        Public ReadOnly Property gki As String
+        Public ReadOnly Property ChosenLevel As String
             Get
                 If gkc.Checked Then Return Strings2.cyq()
                 If gkd.Checked Then Return Strings2.cys()

@@ -1566,7 +1566,7 @@ Public Class FileBrowserForm
                     If row.Cells(0).Value = True And Not _
                         String.Equals(CStr(row.Cells(Strings2.cym).Value), Strings2.cyo, _
                                       System.StringComparison.InvariantCultureIgnoreCase) Then
-                        row.Cells(Strings2.cym).Value = permissionDialog.gki
+                        row.Cells(Strings2.cym).Value = permissionDialog.ChosenLevel
                         row.Cells(Strings2.cyn).Value = permissionDialog.InheritValue
 
 
