@@ -2,7 +2,7 @@
 ' SharePointConnection.ActivityLogDialog shows), written from the calls of its five files: its base under the other
 ' version's name (Contracts.ProcessTaskBase = AppEnvironmentHost.FormBase, with the pages, the progress window and
 ' the cancel flag the files read), the page fields the constructor sets and the loaders read under other names
-' (cao = the summary page, designLogsControl = the error list page), the grid-row helpers, the two log pages'
+' (summaryControl = the summary page, designLogsControl = the error list page), the grid-row helpers, the two log pages'
 ' loaders and the export that Serialize calls. The run's Access log is read through Jet OLE DB, as the exports read it.
 Imports System.Data.OleDb
 Imports Controls2
@@ -144,7 +144,7 @@ Namespace MappingWizard
         Private SummaryCheck As ToolStripButton
 
         ''' <summary>The summary page, as PopulateActivityGrid names it.</summary>
-        Private ReadOnly Property cao() As WizardFramework.GridContainer
+        Private ReadOnly Property summaryControl() As WizardFramework.GridContainer
             Get
                 Return ImportingSummaryMessageNode
             End Get

@@ -15,10 +15,10 @@ Partial Public Class ActivityLogExporter
         Dim m_objGrid As DataGridView = Nothing
 
         Try
-            ' DirectCast throws InvalidCastException when cao is not a GridContainer. That
+            ' DirectCast throws InvalidCastException when summaryControl is not a GridContainer. That
             ' exception goes to the outermost Catch, which only logs, so the grid gets no row at
             ' all.
-            m_objGrid = DirectCast(cao, GridContainer).ContentView
+            m_objGrid = DirectCast(summaryControl, GridContainer).ContentView
             PrepareGrid(m_objGrid)
             GridHelper.BeginControlUpdate(m_objGrid)
 
