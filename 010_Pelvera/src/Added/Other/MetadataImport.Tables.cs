@@ -43,7 +43,7 @@ namespace MetadataImport
     {
     }
 
-    // ExportFileHandler (the export files of a working mode) is in Added/Other/SettingsTables.R3.cs.
+    // ExportFileHandler (the export files of a working mode) is in Added/Other/SettingsTables.SourceLoaders.cs.
 
     /// <summary>Writes the project's data of a working mode.</summary>
     public partial class DataWriter
@@ -53,7 +53,7 @@ namespace MetadataImport
         }
     }
 
-    // SourceConnector and JobExporter (the source handler of a working mode) are in Added/Other/SettingsTables.R3.cs.
+    // SourceConnector and JobExporter (the source handler of a working mode) are in Added/Other/SettingsTables.SourceLoaders.cs.
 }
 
 namespace a
