@@ -9,7 +9,7 @@
 '   TitlePage, SummaryPage, GridPage = IntroPage, DescriptionPage, DescriptionForm, DescriptionDialog, MoveFilesPage
 '   (project aliases, 027 App.vbproj, the page sets' block);
 ' - MarkDirty(True) = the navigators' Dirty(True) (the page loads its values again when next shown; 017
-'   Added/For027.WizardPageDirty.vb);
+'   Added/WizardPageBase.Dirty.vb);
 ' - DocumentWithMacro.GetVersion = the task's type (the twins hand the task page GetTaskType where the sets hand it
 '   GetVersion, and DynamicTaskPage chooses its pages on the task type where ModePageSet chooses on GetVersion);
 ' - ActivityExport.ProjectSettings (the set that holds the connection DatabaseSettingsPage opens, as MainTaskPage holds
