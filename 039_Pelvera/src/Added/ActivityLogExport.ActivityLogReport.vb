@@ -27,7 +27,7 @@
 '    labels of that form (FirstTotalLabel, SecondTotalLabel, lbSPSiteCount, lbADCount, lblEx2kCount, lblFSCount), its
 '    duplicates check box and link stand on no page: plain controls. AllUsers/ExtraValue: the result icon (TaskIcon).
 '  - the writers' and fills' calls on the host's progress reporter, GridHelper, CsvFormatter, ActivityLogStore under this
-'    version's names; its log constants and the grid delegates; 018's TaskSettings calls (018 Added/For039.ActivityLogReport.cs).
+'    version's names; its log constants and the grid delegates; 018's TaskSettings calls (018 Added/TaskSettings.RunCopy.cs).
 Imports System.Data
 Imports System.Data.OleDb
 Imports Pelvera.XPlica.Exporting.Schema
