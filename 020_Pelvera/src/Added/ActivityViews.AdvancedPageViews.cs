@@ -1,6 +1,6 @@
 // 027's results viewer (Pelvera/Dockit/UIManagement/TaskActivityViewer) creates these pages by the same names and reads
 // them through this part's own page contracts (Pelvera.DocKIT.Controls, as its ITaskActivityViewer): each page answers
-// them with the members it already has (IActivityPageView's own members: WizardFramework.GridContainer.For027.cs).
+// them with the members it already has (IActivityPageView's own members: WizardFramework.GridContainer.cs).
 namespace ActivityViews
 {
     public partial class ActivityPageView2 : Pelvera.DocKIT.Controls.IAdvancedActivityPageView

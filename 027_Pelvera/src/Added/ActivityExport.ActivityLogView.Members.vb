@@ -11,7 +11,7 @@ End Namespace
 Namespace ReportData
     ''' <summary>
     ''' A page of the activity-log dialog as these files name it: part 020's grid page as the dialog's page type
-    ''' (WizardFramework.GridContainer, 020 Added/WizardFramework.GridContainer.For027.cs).
+    ''' (WizardFramework.GridContainer, 020 Added/WizardFramework.GridContainer.cs).
     ''' </summary>
     Public Class GridHostControl
         Inherits ActivityViews.ActivityPageView

@@ -2,7 +2,7 @@
 ' written from their callers: ActivityExport.ActivityLogItem implements the entry, SharePointConnection.ActivityLogDialog
 ' shows it with a viewer, and the viewers derive from FormBase. Where part 020 holds the same contract under its own
 ' name (ITaskHistory, ITaskActivityController, ITaskActivityViewer), these inherit it. The dialog's page type,
-' WizardFramework.GridContainer, is in 020 (Added/WizardFramework.GridContainer.For027.cs).
+' WizardFramework.GridContainer, is in 020 (Added/WizardFramework.GridContainer.cs).
 Imports Pelvera.Windows.Application.UI
 
 Namespace AppEnvironmentHost
