@@ -4,7 +4,7 @@
 '   TreeGridRow; 027's twin MappingValidationDialog names them ValidationGridView / FormulaColumn / RowBindingSource);
 '   ErrorRows are the grid's top rows (each an item, its ErrorRows the steps of the evaluation); DealyedAutoSizeColumns
 '   is raised once rows have been added, so the dialog sizes the columns to the results;
-' - its evaluator ListUpdaterEngine.DestinationClient stands in 027 (Added/For022.ValidationDialog.DestinationClient.vb);
+' - its evaluator ListUpdaterEngine.DestinationClient stands in 027 (Added/ListUpdaterEngine.DestinationClient.vb);
 ' - ItemLocator: the rows of the task's lookup file whose file location column holds the item.
 
 Namespace SharedControls
