@@ -3,7 +3,7 @@
 ' - the connection SharePointClientHost.SharePointConnection2 (032's HttpRequestManager): OpenSite = Connect;
 ' - the site (coreRemoteSite, 032's SPWeb): GetWebSiteURL = the web's URL (the twin's GetSharePointListUrl),
 '   GetObjectsFromSite = GetRemoteObject (the web reports a list as RemoteObjectType.List, which the form reads as
-'   SPList), GetLists (= Lists, 032 Added/For027.vb); its libraries (032's SPList): GetTitle, GetUrl (the list's absolute URL, which
+'   SPList), GetLists (= Lists, 032 Added/SPWeb.UrlAndLists.vb); its libraries (032's SPList): GetTitle, GetUrl (the list's absolute URL, which
 '   GetObjectsFromSite opens), IsHidden, GetFields; their columns (032's SPField): IsVisible = not Hidden,
 '   IsReadOnly = ReadOnlyField, TypeAsString and TypeDisplayName = the field's type (the twin's SchemaFieldType);
 ' - the form's fields: operationalRequestDispatcher (the task's content source it is opened for), coreRemoteSite,
