@@ -1,4 +1,4 @@
-' The task's webs as the task wizard's pages read them from their navigator (the web contracts: 032's Added/For039.SharePointSite.vb).
+' The task's webs as the task wizard's pages read them from their navigator (the web contracts: 032's Added/ISharePointSite.vb).
 
 Namespace Pelvera.XPlica.UIManagement
 
