@@ -1,6 +1,6 @@
 // The mapping templates under the names 039's mapping templates window (ActivityLogExport.MappingSettingsForm) calls
 // them by (another version's store API): a template of that name – the saved one, or a new one when none is saved –
-// (create – For039.MappingSettings.cs –, Create, Retrieve, Load, New and the hashed LoadOrCreate), emptied (ResetMapping), renamed before it is saved under
+// (create – MappingSettings.NewTemplate.cs –, Create, Retrieve, Load, New and the hashed LoadOrCreate), emptied (ResetMapping), renamed before it is saved under
 // the new name (Rename), deleted (DeleteMapping) and saved (the hashed Save). The SharePoint templates, not Office 365's.
 namespace Pelvera.XPlica
 {
