@@ -11,7 +11,7 @@
 '   TaskRunnerMarquee/TaskRunnerStatusUpdate and calls OnTaskRunnerStatusUpdate; the dialog's own field movingProcessor;
 ' - CredentialLookup.DefaultLocation (the target box's first value, replaced by the task's), ConfigurationSource.SourceType
 '   (the task type);
-' - MoveProcessResult.DocumentsWereMoved/NoDocumentsWereMoved: 010's Complete/Incomplete (010 Added/For027.Move.cs).
+' - MoveProcessResult.DocumentsWereMoved/NoDocumentsWereMoved: 010's Complete/Incomplete (010 Pelvera/Dockit/Importing/ProcessManagement/MoveProcessResult.cs).
 Namespace SharePointConnection
 
     Friend NotInheritable Class FileMoveConstants

@@ -1,5 +1,5 @@
 // What a delete does with a folder's contents: read by the engine (TaskRunnerCore.Start/.UpdateProcess/.ProcessFoldersAndItems), UpdateRunner and 022's folder
-// options page (For022.FolderOptionsPage).
+// options page (FolderOptions.TraverseFolder).
 namespace Pelvera.DocKIT.AllList.Updating
 {
     /// <summary>What happens to a folder's contents when the folder is deleted.</summary>
