@@ -585,7 +585,7 @@ Partial Public Class MainForm
         ' The property is added before the array is rebuilt, so the new entry is included in
         ' the copy below.
         AddCustomProperty()
-        MetadataHandler._inputProperties = Nothing ''BUG7262: Clearing the custom properties details which is added in properties list
+        MetadataHandler._inputProperties = Nothing ' Clearing the custom properties details which is added in properties list
         Try
             ' The array is rebuilt from the list view text in display order, so it mirrors the
             ' list exactly, removed items included. With an empty list the loop does not run
