@@ -171,10 +171,10 @@ Module Startup
                         ' Provider value 1 takes the site login form path, which sets neither
                         ' _credentials nor _userName here.
                         If _stsProvider = 1 Then
-                            Using loPFP As New SiteLoginForm(_siteUrl)
+                            Using loginForm As New SiteLoginForm(_siteUrl)
 
-                                loPFP.SetCredentials(StringTable.SiteLoginText())
-                                If loPFP.ShowDialog() = DialogResult.OK Then
+                                loginForm.SetCredentials(StringTable.SiteLoginText())
+                                If loginForm.ShowDialog() = DialogResult.OK Then
                                     bRunIt = True
                                     SaveTaskHistory(StringTable.InProgressText(), False)
                                 Else
