@@ -512,30 +512,30 @@ Module Startup
             If _taskName IsNot Nothing AndAlso Not String.IsNullOrEmpty(_taskName) Then
                 If (HostHelper.IsTaskExists(_taskName)) Then
 
-                    Dim objRF As TaskLoader = New TaskLoader(_taskName, StringTable.TextAt1026x14())
+                    Dim savedTask As TaskLoader = New TaskLoader(_taskName, StringTable.TextAt1026x14())
 
-                    If objRF IsNot Nothing Then
+                    If savedTask IsNot Nothing Then
                         ' The marker prefix is what GetScheduleTaskDetails reads as suppressed.
-                        If objRF.IsScaledFile() Then
-                            _taskTitle = String.Concat(StringTable.TextAt0x2(), objRF.ScheduleProfile)
+                        If savedTask.IsScaledFile() Then
+                            _taskTitle = String.Concat(StringTable.TextAt0x2(), savedTask.ScheduleProfile)
 
                         Else
-                            _taskTitle = objRF.ScheduleProfile
+                            _taskTitle = savedTask.ScheduleProfile
 
                         End If
-                        _authMode = objRF.DestinationSite.Authentication
-                        _stsProvider = objRF.DestinationSite.Provider
-                        _siteUrl = objRF.DestinationSite.URL
+                        _authMode = savedTask.DestinationSite.Authentication
+                        _stsProvider = savedTask.DestinationSite.Provider
+                        _siteUrl = savedTask.DestinationSite.URL
                         ' Only the settings values are kept, so the loader's history, log and file
                         ' manager are disposed at once.
-                        If objRF.TaskHistory IsNot Nothing Then
-                            objRF.TaskHistory.Dispose()
+                        If savedTask.TaskHistory IsNot Nothing Then
+                            savedTask.TaskHistory.Dispose()
                         End If
-                        If objRF.TaskLog IsNot Nothing Then
-                            objRF.TaskLog.Dispose()
+                        If savedTask.TaskLog IsNot Nothing Then
+                            savedTask.TaskLog.Dispose()
                         End If
-                        If objRF.FileManager IsNot Nothing Then
-                            objRF.FileManager.Dispose()
+                        If savedTask.FileManager IsNot Nothing Then
+                            savedTask.FileManager.Dispose()
                         End If
                     End If
                 End If
