@@ -1343,9 +1343,9 @@ Friend Class MsgReader
         Dim dt As DateTime = DateTime.MinValue
         Dim fId As New System.Runtime.InteropServices.ComTypes.FILETIME()
         Dim i As Integer = BitConverter.ToInt32(dateBytes, 0)
-        Dim jI As Integer = BitConverter.ToInt32(dateBytes, 4)
+        Dim highPart As Integer = BitConverter.ToInt32(dateBytes, 4)
         fId.dwLowDateTime = i
-        fId.dwHighDateTime = jI
+        fId.dwHighDateTime = highPart
         ' The low half is masked with &HFFFFFFFFL because a 32-bit value with its top bit set is
         ' negative and would sign-extend over the high half. For example, a low half of -1 becomes
         ' 4294967295. The result is UTC, unlike the local times stored by Getpropvalue. dateBytes
