@@ -312,7 +312,7 @@ Namespace Forms
         ''' </summary>
         Private Shared Function FormatByteSize(ByVal myStorageSpace As String) As String
             Dim myMetric As Double = 0.0
-            Dim myMS As String = String.Empty
+            Dim sizeText As String = String.Empty
             Dim convertValue As String = String.Empty
             If (Double.TryParse(myStorageSpace, myMetric)) Then
 
@@ -334,8 +334,8 @@ Namespace Forms
             End If
             ' Math.Round rounds half to even by default, and ToString uses the current culture's
             ' decimal separator.
-            myMS = [String].Concat(Math.Round(myMetric, 1).ToString(), StringTable.ByteSizeSeparator(), convertValue)
-            Return myMS
+            sizeText = [String].Concat(Math.Round(myMetric, 1).ToString(), StringTable.ByteSizeSeparator(), convertValue)
+            Return sizeText
 
         End Function
 
