@@ -398,20 +398,20 @@ Namespace Forms
 
         Private Sub OpenProxySettings(ByVal sender As Object, ByVal e As EventArgs)
 
-            Dim oHPS As ProxySettingsDialog = New ProxySettingsDialog()
+            Dim proxyDialog As ProxySettingsDialog = New ProxySettingsDialog()
 
             ' The default dialog is used when the proxy file is missing or reads as Nothing.
             If (File.Exists(AppEnvironment.ApplicationResourcesPath() & StringTable.ProxySettingsFileName())) Then
                 Dim proxySettings As HttpProxySettings = New HttpProxySettings()
                 proxySettings = XmlFileReader(Of HttpProxySettings).Read(AppEnvironment.ApplicationResourcesPath() & StringTable.ProxySettingsFileName())
                 If Not proxySettings Is Nothing Then
-                    oHPS.Dispose()
-                    oHPS = New ProxySettingsDialog(proxySettings)
+                    proxyDialog.Dispose()
+                    proxyDialog = New ProxySettingsDialog(proxySettings)
                 End If
             End If
 
-            oHPS.ShowDialog(Me)
-            oHPS.Dispose()
+            proxyDialog.ShowDialog(Me)
+            proxyDialog.Dispose()
 
         End Sub
 
