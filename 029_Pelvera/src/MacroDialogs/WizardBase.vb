@@ -558,14 +558,14 @@ Namespace MacroDialogs
 					If Views.ContainsKey(viewName) Then
 						' Make sure that each view always handles its own instance of the wizard
 						oNewView = CType(Views(viewName), WizardFormView)
-						' Cached views get hI2ua reassigned on every activation, not only when
+						' Cached views get Navigator reassigned on every activation, not only when
 						' they are created.
-						oNewView.hI2ua = Me
+						oNewView.Navigator = Me
 					Else
 						' Create the requested view through the abstract method overridden
 						' in the descendant classes
 						oNewView = CreateFormView(viewName)
-						oNewView.hI2ua = Me
+						oNewView.Navigator = Me
 
 						' Add throws if the key already exists. The exception is logged below, and
 						' the panel is left without a view because the old one has already been
