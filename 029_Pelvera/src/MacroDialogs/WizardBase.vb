@@ -573,7 +573,7 @@ Namespace MacroDialogs
 						Views.Add(oNewView.BmtMh, oNewView)
 
 						' After activating view
-						oNewView.oe = False
+						oNewView.IsLoaded = False
 					End If
 
 					' Ensure that visual settings remain consistent
