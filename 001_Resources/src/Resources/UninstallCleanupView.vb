@@ -59,7 +59,7 @@ Friend Class UninstallCleanupView
 
     Public Overrides Sub Save()
         Try
-            CleanupTaskInfo.J9m6TZ = Me.ScheduleTaskOption.Checked
+            CleanupTaskInfo.CleanupScheduledTasks = Me.ScheduleTaskOption.Checked
             CleanupTaskInfo.ap = Me.WorkerFilesOption.Checked
             CleanupTaskInfo.ao = Me.StoredProfileOption.Checked
             CleanupTaskInfo.aq = Me.UninstallOption.Checked
