@@ -60,7 +60,7 @@ Friend Class UninstallCleanupView
     Public Overrides Sub Save()
         Try
             CleanupTaskInfo.CleanupScheduledTasks = Me.ScheduleTaskOption.Checked
-            CleanupTaskInfo.ap = Me.WorkerFilesOption.Checked
+            CleanupTaskInfo.CleanupWorkerFiles = Me.WorkerFilesOption.Checked
             CleanupTaskInfo.ao = Me.StoredProfileOption.Checked
             CleanupTaskInfo.aq = Me.UninstallOption.Checked
         Catch ex As Exception
