@@ -61,7 +61,7 @@ Friend Class UninstallCleanupView
         Try
             CleanupTaskInfo.CleanupScheduledTasks = Me.ScheduleTaskOption.Checked
             CleanupTaskInfo.CleanupWorkerFiles = Me.WorkerFilesOption.Checked
-            CleanupTaskInfo.ao = Me.StoredProfileOption.Checked
+            CleanupTaskInfo.CleanupStoredProfiles = Me.StoredProfileOption.Checked
             CleanupTaskInfo.aq = Me.UninstallOption.Checked
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.Ό(), StringTable.Ύ(), ex.Message)
