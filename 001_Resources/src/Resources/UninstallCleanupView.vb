@@ -62,7 +62,7 @@ Friend Class UninstallCleanupView
             CleanupTaskInfo.CleanupScheduledTasks = Me.ScheduleTaskOption.Checked
             CleanupTaskInfo.CleanupWorkerFiles = Me.WorkerFilesOption.Checked
             CleanupTaskInfo.CleanupStoredProfiles = Me.StoredProfileOption.Checked
-            CleanupTaskInfo.aq = Me.UninstallOption.Checked
+            CleanupTaskInfo.UninstallProduct = Me.UninstallOption.Checked
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.Ό(), StringTable.Ύ(), ex.Message)
         Finally
