@@ -126,7 +126,7 @@ Namespace DestinationTrees
     ''' designer calls feed SPTreeView's properties (in the designer's order: EnableFolderCaching, EnumerationLevel,
     ''' LoadLibrariesOnly, RequestManager, RootUrl, SearchQuery, SearchServiceType, ShowByTitle, SubView,
     ''' UsePortalAreaHierarchy, ViewID, ViewQuery); the load call is its Load. Its nodes are SPTreeNode
-    ''' (032 Added/SPTreeNode.For027.vb).
+    ''' (032 Added/SPTreeNode.DestinationTreeNode.vb).
     ''' </summary>
     Public Class DestinationTreeControl
         Inherits Pelvera.SharePoint.Remoting.UI.SPTreeView
