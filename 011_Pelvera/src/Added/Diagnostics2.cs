@@ -24,7 +24,7 @@ namespace Diagnostics2
         public static PelveraLogging::Logging.ILogWriter GetDefaultInstance() => GetLogger();
         public static PelveraLogging::Logging.ILogWriter CurrentInstance() => GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetTraceManager() => GetLogger();
-        public static PelveraLogging::Logging.ILogWriter __n11f437edcd80159c3002a383() => GetLogger();
+        public static PelveraLogging::Logging.ILogWriter GetActiveLogWriter() => GetLogger();
         public static void __n280f089b980c4d8c15c495e0(Action action) => Trace(action);
 
         /// <summary>Runs the action only while tracing is on.</summary>

@@ -12,7 +12,7 @@ namespace Diagnostics2
         public static PelveraLogging::Logging.ILogWriter GetWriter() => LogHost.GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetOperationLogger() => LogHost.GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetLogService() => LogHost.GetLogger();
-        public static PelveraLogging::Logging.ILogWriter __n11f437edcd80159c3002a383() => LogHost.GetLogger();
+        public static PelveraLogging::Logging.ILogWriter GetActiveLogWriter() => LogHost.GetLogger();
 
         /// <summary>Runs a logging action only while tracing is on.</summary>
         public static void Post(Action action) => LogHost.Trace(action);

@@ -43,7 +43,7 @@ namespace ExcelExport
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt4228Len28(), new string[] { exception.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt4228Len28(), new string[] { exception.Message.ToString() });
             }
         }
 
@@ -61,7 +61,7 @@ namespace ExcelExport
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt30602Len36(), new string[] { exception.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt30602Len36(), new string[] { exception.Message.ToString() });
             }
         }
 
@@ -126,7 +126,7 @@ namespace ExcelExport
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt1164Len52(), new string[] { exception.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt5452Len64(), StringTable.DecodeAt1164Len52(), new string[] { exception.Message.ToString() });
             }
         }
 
@@ -169,7 +169,7 @@ namespace ExcelExport
                                 }
                                 catch (Exception exception)
                                 {
-                                    DiagnosticLogger.__n11f437edcd80159c3002a383()
+                                    DiagnosticLogger.GetActiveLogWriter()
                                         .WriteError(Guid.NewGuid(), StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { exception.Message.ToString() });
                                 }
                             }
@@ -182,14 +182,14 @@ namespace ExcelExport
                     }
                     catch (Exception exception2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.NewGuid(), StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), exception2.Message.ToString() });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.NewGuid(), StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), exception2.Message.ToString() });
                     }
                 }
                 this.writer.Flush();
             }
             catch (Exception exception3)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { exception3.Message.ToString() });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt208Len64(), StringTable.DecodeAt34748Len46(), new string[] { exception3.Message.ToString() });
             }
         }
 

@@ -36,7 +36,7 @@ namespace ExcelExport
                 WorkbookPart = xlPackage.AddWorkbookPart();
                 WorkbookPart.Workbook = new global::DocumentFormat.OpenXml.Spreadsheet.Workbook();
             }
-            catch (System.Exception ex) { Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt25584Len16(), StringTable.DecodeAt4228Len28(), new string[] { ex.Message }); }
+            catch (System.Exception ex) { Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt25584Len16(), StringTable.DecodeAt4228Len28(), new string[] { ex.Message }); }
         }
 
         internal void Open()
@@ -48,7 +48,7 @@ namespace ExcelExport
                 // previous value, which may be null.
                 WorkbookPart = xlPackage.WorkbookPart;
             }
-            catch (System.Exception ex) { Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.NewGuid(), StringTable.DecodeAt25584Len16(), StringTable.DecodeAt36168Len24(), new string[] { ex.Message }); }
+            catch (System.Exception ex) { Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.NewGuid(), StringTable.DecodeAt25584Len16(), StringTable.DecodeAt36168Len24(), new string[] { ex.Message }); }
         }
 
         internal void Save2()

@@ -35,7 +35,7 @@ namespace ExcelExport
                 // with spaces still gives a valid root element.
                 writer.WriteStartElement(XmlConvert.EncodeName(lm));
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt4228Len28(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt4228Len28(), new string[] { ex.Message }); }
         }
 
         StreamWriter OpenWriter(bool append)
@@ -45,7 +45,7 @@ namespace ExcelExport
             {
                 streamWriter = FileSystem.LongPathFile.OpenStreamWriter(lo, append, System.Text.Encoding.UTF8);
             }
-            catch (Exception ex) { streamWriter = null; DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt8798Len36(), new string[] { ex.Message }); }
+            catch (Exception ex) { streamWriter = null; DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt8798Len36(), new string[] { ex.Message }); }
             return (streamWriter);
         }
 
@@ -64,7 +64,7 @@ namespace ExcelExport
                 writer = new XmlTextWriter(stream, System.Text.Encoding.UTF8);
                 writer.Formatting = Formatting.Indented;
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt30602Len36(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt30602Len36(), new string[] { ex.Message }); }
         }
 
         internal override void SetColumnNames(List<string> names)
@@ -132,16 +132,16 @@ namespace ExcelExport
                                     // written.
                                     writer.WriteElementString(XmlConvert.EncodeLocalName(header), value);
                                 }
-                                catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt30262Len34(), lm, ex.Message }); }
+                                catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt30262Len34(), lm, ex.Message }); }
                             }
                         }
                     }
 
-                    catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), lm, ex.Message, ex.StackTrace }); }
+                    catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), lm, ex.Message, ex.StackTrace }); }
                     writer.WriteEndElement();
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { ex.Message }); }
         }
 
         internal override void EndDocument()

@@ -194,7 +194,7 @@ namespace ExportTasks
             }
             catch (Exception Exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText277(), new string[] { Exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText277(), new string[] { Exception.Message });
             }
         }
         #endregion
@@ -227,7 +227,7 @@ namespace ExportTasks
             catch (Exception ex)
             {
                 // The error log itself blocks on an async call through .Result.
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.GetList().__n3a21fcf66279c01ec0056d00().Result, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.GetList().__n3a21fcf66279c01ec0056d00().Result, ex.Message });
             }
         }
  
@@ -273,7 +273,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { qy.__n75d6f53eed260574c386292f(), ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { qy.__n75d6f53eed260574c386292f(), ex.Message });
             }
         }
 
@@ -359,7 +359,7 @@ namespace ExportTasks
                     catch (Exception ex)
                     {
                         MarkDownloadFailed();
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { _LocalFilePath, ex.Message });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { _LocalFilePath, ex.Message });
                     }
                 }
 
@@ -405,7 +405,7 @@ namespace ExportTasks
                 _FileUpdateRow.Revision = -1;
                 _HyperActionRow.Path = StringTable.ReadText272();
                 _HyperActionRow.Owner = StringTable.ReadText273();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { StringTable.DecodeAt988Len54(), _LocalFilePath, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { StringTable.DecodeAt988Len54(), _LocalFilePath, ex.Message });
             }
             catch (IOException ex)
             {
@@ -413,7 +413,7 @@ namespace ExportTasks
                 _FileUpdateRow.Revision = -1;
                 _HyperActionRow.Path = StringTable.ReadText272();
                 _HyperActionRow.Owner = StringTable.DecodeAt1896Len76();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
             }
             catch (Exception ex)
             {
@@ -421,7 +421,7 @@ namespace ExportTasks
                 _FileUpdateRow.Revision = -1;
                 _HyperActionRow.Path = StringTable.ReadText272();
                 _HyperActionRow.Owner = "";
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadText266(), new string[] { _LocalFilePath, ex.Message });
             }
         }
 
@@ -434,7 +434,7 @@ namespace ExportTasks
             // caller's logs.
             if (TryDownloadFile(fileStream))
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), qx.__n35486bd99d56c30be7b46863() });
+                DiagnosticLogger.GetActiveLogWriter().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), qx.__n35486bd99d56c30be7b46863() });
             }
             else
             {
@@ -483,7 +483,7 @@ namespace ExportTasks
                 // Any exception counts as not downloaded, so the caller marks the item failed
                 // instead of propagating.
                 isDownloaded = false;
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt21682Length52(), new string[] { fileUrl, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt21682Length52(), new string[] { fileUrl, ex.Message });
             }
 
             return isDownloaded;

@@ -56,7 +56,7 @@ namespace ExportTasks
 				}
 				catch (Exception ex)
 				{
-					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt9674Length46(), ex.Message);
+					DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt9674Length46(), ex.Message);
 				}
 			});
 		}
@@ -114,7 +114,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt12034Length50(), State.ListName, ex.Message, ex.StackTrace);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.ReadTextAt12034Length50(), State.ListName, ex.Message, ex.StackTrace);
 			}
 		}
 		internal void WriteDataSetToFile()
@@ -131,7 +131,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.DecodeAt232Len10(), State.SourceUrl, ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadTextAt13072Length58(), StringTable.DecodeAt232Len10(), State.SourceUrl, ex.Message);
 			}
 		}
 	}

@@ -65,7 +65,7 @@ namespace ExportTasks
                     {
                         fileStatistics.Revision = -1;
                         exportStatistics.Revision = -1;
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { StringTable.ReadText278() });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { StringTable.ReadText278() });
                         return;
                     }
                     itemUrl = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(webUrl), itemPath);
@@ -113,7 +113,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { ex.Message });
             }
         }
 
@@ -201,7 +201,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt574Length14(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt574Length14(), new string[1] { ex.Message });
             }
             // Reached when a range check rejects, when the version type matches no branch, or
             // after an exception, so any of these skips the version.
@@ -353,7 +353,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText276(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText276(), new string[1] { ex.Message });
             }
         }
 
@@ -416,7 +416,7 @@ namespace ExportTasks
                                 {
                                     if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
                                     }
                                     else
                                     {
@@ -430,7 +430,7 @@ namespace ExportTasks
                             {
                                 if (await WriteContentAsync(stream))
                                 {
-                                    DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                    DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
                                 }
                                 else
                                 {
@@ -450,7 +450,7 @@ namespace ExportTasks
                                     {
                                         if (await WriteContentAsync(stream))
                                         {
-                                            DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                            DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
                                         }
                                         else
                                         {
@@ -465,7 +465,7 @@ namespace ExportTasks
                                     }
                                     else if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
                                     }
                                     else
                                     {
@@ -479,7 +479,7 @@ namespace ExportTasks
                         }
                         catch (Exception ex)
                         {
-                            DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText269(), new string[3]
+                            DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText269(), new string[3]
                             {
                                 zp.x4GjlZ(),
                                 StringTable.ReadText270(),
@@ -523,7 +523,7 @@ namespace ExportTasks
                 exportStatistics.Revision = -1;
                 fileStatistics.Tag = StringTable.ReadText272();
                 fileStatistics.Owner = StringTable.ReadText273();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex2.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex2.Message });
             }
             catch (IOException ex3)
             {
@@ -531,7 +531,7 @@ namespace ExportTasks
                 exportStatistics.Revision = -1;
                 fileStatistics.Tag = StringTable.ReadText272();
                 fileStatistics.Owner = StringTable.ReadText275();
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex3.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText274(), new string[1] { ex3.Message });
             }
             catch (Exception ex4)
             {
@@ -539,7 +539,7 @@ namespace ExportTasks
                 exportStatistics.Revision = -1;
                 fileStatistics.Tag = StringTable.ReadText272();
                 fileStatistics.Owner = string.Empty;
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { ex4.Message, ex4.StackTrace });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { ex4.Message, ex4.StackTrace });
             }
         }
 
@@ -558,7 +558,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText263(), new string[2] { ex.Message, itemPath });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText263(), new string[2] { ex.Message, itemPath });
             }
             // Returns false on any exception, so the callers treat it as a failed write.
             return written;
@@ -633,7 +633,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteWarning(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[3]
+                        DiagnosticLogger.GetActiveLogWriter().WriteWarning(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[3]
                         {
                             StringTable.ReadText262(),
                             entryName,
@@ -667,7 +667,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText261(), new string[1] { ex.Message });
             }
         }
 
@@ -716,7 +716,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText257(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText257(), new string[1] { ex.Message });
             }
         }
 
@@ -752,7 +752,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28848Length32(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28848Length32(), new string[1] { ex.Message });
             }
         }
 
@@ -780,7 +780,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28236Length42(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadTextAt28236Length42(), new string[1] { ex.Message });
             }
         }
 
@@ -833,7 +833,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(task.LogId, StringTable.ReadText256(), StringTable.DecodeAt23390Len54(), new string[1] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.DecodeAt23390Len54(), new string[1] { ex.Message });
             }
         }
     }

@@ -40,7 +40,7 @@ namespace ExportTasks
                 if(string.IsNullOrEmpty(this.CurrentItemName))
                 {
                     this.CurrentItemName = string.Empty;
-                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteWarning
+                    Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteWarning
                     (
                         this.LogGuid, 
                         App.Resources.StringTable.ReadText312(), 
@@ -77,7 +77,7 @@ namespace ExportTasks
                 this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
             }
         }
         
@@ -197,7 +197,7 @@ namespace ExportTasks
                 this.RecordData.ResultNumber = -1;
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
                 canExport = false;
             }
             return canExport;
@@ -243,7 +243,7 @@ namespace ExportTasks
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
             }
         }
         
@@ -260,7 +260,7 @@ namespace ExportTasks
                 // the logger chooses to run them.
                 Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -281,7 +281,7 @@ namespace ExportTasks
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                     this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText316();
                     
-                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError
+                    Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError
                     (
                         this.LogGuid, 
                         App.Resources.StringTable.ReadText312(), 
@@ -293,7 +293,7 @@ namespace ExportTasks
             
                 Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -313,7 +313,7 @@ namespace ExportTasks
                 
                 Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -358,7 +358,7 @@ namespace ExportTasks
 
                 Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -400,7 +400,7 @@ namespace ExportTasks
                 
                 Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
                 (
-                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
                         System.Guid.Empty, 
                         App.Resources.StringTable.ReadText312(), 
@@ -436,7 +436,7 @@ namespace ExportTasks
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
@@ -445,7 +445,7 @@ namespace ExportTasks
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
             }
         }
         
@@ -503,7 +503,7 @@ namespace ExportTasks
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText272();
                 this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
             }
             catch(System.Exception exception)
             {
@@ -512,7 +512,7 @@ namespace ExportTasks
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
             }
         }
     }

@@ -121,7 +121,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.Е(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.Е(),
 					ex.Message);
 			}
 		}
@@ -252,7 +252,7 @@ namespace ExportTasks
 								}
 								catch (Exception ex)
 								{
-									DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len64(),
+									DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len64(),
 										session.__n75d6f53eed260574c386292f(), ex.Message);
 								}
 							}
@@ -269,7 +269,7 @@ namespace ExportTasks
 						}
 						catch (Exception ex)
 						{
-							DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len38(),
+							DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len38(),
 								session.__n75d6f53eed260574c386292f(), ex.Message, ex.StackTrace);
 						}
 					}
@@ -288,7 +288,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), session.__n75d6f53eed260574c386292f(), StringTable.DecodeAt12160Len38(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), session.__n75d6f53eed260574c386292f(), StringTable.DecodeAt12160Len38(),
 					ex.Message);
 			}
 		}
@@ -321,7 +321,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31600Length64(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31600Length64(), ex.Message);
 			}
 		}
 
@@ -350,7 +350,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8308Len50(), session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8308Len50(), session.__n75d6f53eed260574c386292f(), ex.Message);
 			}
 		}
 
@@ -384,7 +384,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8974Len74(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8974Len74(),
 					session.__n75d6f53eed260574c386292f(), ex.Message);
 			}
 
@@ -422,7 +422,7 @@ namespace ExportTasks
 							await AddDateFieldAsync(versionElement, batch);
 						}
 
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadText009(),
+						DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadText009(),
 							StringTable.ReadText010(), session.GetList().BYp5WZ(), StringTable.DecodeAt2422Len46());
 
 						// Columns are fetched in parallel, up to twice the processor count, each
@@ -437,7 +437,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
 					StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
 			}
 
@@ -484,7 +484,7 @@ namespace ExportTasks
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
 							StringTable.ReadText010(), session.GetList().BYp5WZ(), column.GetDisplayName(), ex.Message);
 					}
 
@@ -497,19 +497,19 @@ namespace ExportTasks
 			}
 			catch (SoapException ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
 					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(ex.Detail != null ? ex.Detail.OuterXml : string.Empty), ex.Message);
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
 					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
 
 				if (ex.InnerException != null)
 				{
 					var innerException = ex.InnerException;
-					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
+					DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
 					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(innerException?.Message ?? StringTable.ReadText014()));
 				}
@@ -587,7 +587,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt6500Len64(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt6500Len64(),
 					session.__n75d6f53eed260574c386292f(), ex.Message, ex.StackTrace);
 			}
 		}
@@ -670,7 +670,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText008(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText008(),
 					session.__n75d6f53eed260574c386292f(), ex.Message);
 			}
 
@@ -694,7 +694,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt34624Length64(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt34624Length64(),
 					this.session.__n75d6f53eed260574c386292f(), ex.Message);
 			}
 		}
@@ -724,7 +724,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt36050Length44(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt36050Length44(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
 			}
 		}
 
@@ -804,7 +804,7 @@ namespace ExportTasks
 						}
 						catch (Exception ex)
 						{
-							DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31680Length48(),
+							DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31680Length48(),
 								session.__n75d6f53eed260574c386292f(), ex.Message);
 						}
 					}
@@ -868,7 +868,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt30064Length28(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt30064Length28(),
 					session.__n75d6f53eed260574c386292f(), ex.Message);
 			}
 
@@ -900,12 +900,12 @@ namespace ExportTasks
 
 				if (string.IsNullOrWhiteSpace(moveError))
 				{
-					DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
+					DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
 						StringTable.ReadTextAt28074Length40(), this.metadataWriter.cpx, this.metadataFilePath);
 
 					if (LongPathFile.TryMoveFile(this.metadataWriter.cpx.Trim(), this.metadataFilePath.Trim(), out moveError) == true)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
+						DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
 							StringTable.ReadTextAt28074Length40(), this.metadataWriter.cpx, this.metadataFilePath, StringTable.р());
 					}
 				}
@@ -913,11 +913,11 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
 			}
 
 			if (!string.IsNullOrWhiteSpace(moveError))
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), moveError);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), moveError);
 
 		}
 
@@ -932,7 +932,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34344Len36(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34344Len36(),
 					ex.Message);
 			}
 
@@ -1029,7 +1029,7 @@ namespace ExportTasks
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
+						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
 							ex.Message);
 					}
 				}
@@ -1075,7 +1075,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), this.session.__n75d6f53eed260574c386292f(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), this.session.__n75d6f53eed260574c386292f(),
 					ex.Message);
 			}
 		}

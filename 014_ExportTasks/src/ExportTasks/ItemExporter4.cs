@@ -87,7 +87,7 @@ namespace ExportTasks
                             // The stack trace, the item's identifier and its second value are
                             // logged along with the message, so a failed item can be traced
                             // without stopping the run.
-                            DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(),
+                            DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(),
                                 StringTable.ReadText283(), new string[] { ex.StackTrace, item.__n75d6f53eed260574c386292f().ToString(),
                                     item.__nb04be62f1fc5d5795a5df543(), ex.Message });
                         }
@@ -95,7 +95,7 @@ namespace ExportTasks
                 }
                 catch (Exception ex)
                 {
-                    DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadText284(), new string[] { ex.Message });
+                    DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadText284(), new string[] { ex.Message });
                 }
             }
             finally
@@ -152,7 +152,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt35400Length40(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt35400Length40(), new string[] { ex.Message });
             }
         }
         private void _peopleMetadata()
@@ -182,7 +182,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.DecodeAt23390Len54(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.DecodeAt23390Len54(), new string[] { ex.Message });
             }
         }
         private void _peopleplanMetadata()
@@ -207,7 +207,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt1314Length34(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt1314Length34(), new string[] { ex.Message });
             }
         }
     }

@@ -151,7 +151,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				// Errors are logged and not rethrown, so WriteXmlAsync still runs afterwards.
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText298(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText298(), ex.Message);
 			}
 		}
 		private async Task WriteXmlAsync()
@@ -170,7 +170,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText288(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText288(), ex.Message);
 			}
 		}
 	}
@@ -199,7 +199,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText285(), StringTable.ReadText246(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadText285(), StringTable.ReadText246(), ex.Message);
 			}
 		}
 	}

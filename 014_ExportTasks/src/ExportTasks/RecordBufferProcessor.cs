@@ -18,7 +18,7 @@ namespace ExportTasks {
                 _ = data.info;
                 await exporter.SkipItemAsync(data);
             } catch (Exception m) {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt31514Len60(), StringTable.ReadText246(), m.Message);
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt31514Len60(), StringTable.ReadText246(), m.Message);
             }
         }
     }

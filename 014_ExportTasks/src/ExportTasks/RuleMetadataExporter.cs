@@ -46,7 +46,7 @@ namespace ExportTasks
             }
             catch (System.Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText280(), StringTable.ReadTextAt5012Length36(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadText280(), StringTable.ReadTextAt5012Length36(), new string[] { ex.Message });
             }
             // Reached only after an exception; logging uses Guid.Empty because no context exists
             // during static setup.
@@ -64,7 +64,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText280(), StringTable.ReadText281(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText280(), StringTable.ReadText281(), new string[] { ex.Message });
             }
         }
 
@@ -87,7 +87,7 @@ namespace ExportTasks
             }
             catch (System.Exception ex)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText280(), StringTable.ReadText311(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText280(), StringTable.ReadText311(), new string[] { ex.Message });
                 ifSuccess = false;
             }
             return ifSuccess;

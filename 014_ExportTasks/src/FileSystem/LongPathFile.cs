@@ -46,7 +46,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length24(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length24(),
                     new string[] { ex.Message });
             }
             // Also reached after a logged exception on the long path, which retries with the
@@ -64,7 +64,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.Empty;
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt224Length8(), StringTable.ReadTextAt432Length20(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt224Length8(), StringTable.ReadTextAt432Length20(),
                     new string[] { ex.Message });
                 // Unlike the other helpers, this method rethrows after logging.
                 throw;
@@ -108,7 +108,7 @@ namespace FileSystem
                     if (FileHandle.IsInvalid)
                     {
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
                             new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
                         return fStream;
                     }
@@ -125,7 +125,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
                     new string[] { ex.Message });
             }
             fStream = new FileStream(filepath, filemode);
@@ -166,7 +166,7 @@ namespace FileSystem
                     if (FileHandle.IsInvalid)
                     {
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33976Length20(),
                             new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
                         return fStream;
                     }
@@ -181,7 +181,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt8810Length12(),
                     new string[] { ex.Message });
             }
             fStream = new FileStream(filepath, filemode);
@@ -249,7 +249,7 @@ namespace FileSystem
 
                     int lastError = Marshal.GetLastWin32Error();
                     Guid opId = Guid.NewGuid();
-                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33770Length22(),
+                    Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt33770Length22(),
                         new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
                 }
                 else
@@ -258,7 +258,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32904Length32(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32904Length32(),
                     new string[] { ex.Message });
             }
             return filepath;
@@ -284,7 +284,7 @@ namespace FileSystem
                     if (fileHandle.IsInvalid)
                     {
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
                             new string[] { StringTable.ReadTextAt31970Length38(), new System.ComponentModel.Win32Exception(lastError).Message });
                         return 0;
                     }
@@ -302,7 +302,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt32582Length26(),
                     new string[] { ex.Message });
             }
             finally
@@ -338,7 +338,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
                     new string[] { ex.Message });
             }
             return path;
@@ -363,7 +363,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
             }
             return StringTable.ReadTextAt29070Length8() + uio;
         }
@@ -409,7 +409,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
             }
             return longdir;
         }
@@ -427,7 +427,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29894Length32(),
                     new string[] { ex.Message });
             }
             return true;
@@ -453,7 +453,7 @@ namespace FileSystem
             if (sHadle.IsInvalid)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29206Length34(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29206Length34(),
                     new string[] { new System.ComponentModel.Win32Exception(lastError).Message });
             }
         }
@@ -480,7 +480,7 @@ namespace FileSystem
                     {
                         int LastError = Marshal.GetLastWin32Error();
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt28640Length36(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt28640Length36(),
                             new string[] { new System.ComponentModel.Win32Exception(LastError).Message });
                     }
                     CloseHandle(ref sHandle);
@@ -493,7 +493,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26350Length30(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26350Length30(),
                     new string[] { ex.Message });
             }
         }
@@ -517,7 +517,7 @@ namespace FileSystem
                     {
                         int LastError = Marshal.GetLastWin32Error();
                         Guid opId = Guid.NewGuid();
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
                             new string[] { new System.ComponentModel.Win32Exception(LastError).Message });
                     }
                     CloseHandle(ref sHandle);
@@ -530,7 +530,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt26996Length38(),
                     new string[] { ex.Message });
             }
         }
@@ -549,7 +549,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt26686Length16(), new string[] { ex.Message });
             }
             return false;
@@ -569,13 +569,13 @@ namespace FileSystem
                 int LError = Marshal.GetLastWin32Error();
                 lpError = new Win32Exception(LError).Message;
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt26168Length16(), new string[] { LError.ToString(), lpError, srcfilepath, destfilepath });
             }
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt26168Length16(), new string[] { ex.Message, srcfilepath, destfilepath });
             }
             return false;
@@ -603,7 +603,7 @@ namespace FileSystem
                         Guid opId;
                         lpError = new Win32Exception(ErrCode).Message;
                         opId = Guid.Empty;
-                        Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                        Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                             StringTable.ReadTextAt8880Length12(), new string[] { lpError });
                     }
                 }
@@ -616,7 +616,7 @@ namespace FileSystem
             {
                 lpError = ex.Message;
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(),
                     StringTable.ReadTextAt8880Length12(), new string[] { ex.Message });
             }
         }
@@ -640,7 +640,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25736Length12(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25736Length12(),
                         new string[] { ex.Message });
             }
             // Also reached after an exception on the long path, which then checks again through
@@ -677,7 +677,7 @@ namespace FileSystem
             catch (Exception ex)
             {
                 Guid opId = Guid.NewGuid();
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25384Length22(),
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt25384Length22(),
                         new string[] { ex.Message });
             }
             return System.IO.Path.GetFullPath(filepath);

@@ -55,7 +55,7 @@ namespace PermissionExport
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt17150Len30(), StringTable.DecodeAt27860Len40(), new string[] { ex.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt17150Len30(), StringTable.DecodeAt27860Len40(), new string[] { ex.Message });
             }
         }
 
@@ -84,7 +84,7 @@ namespace PermissionExport
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt27166Len32(), StringTable.DecodeAt28278Len46(), new string[] { ex.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt27166Len32(), StringTable.DecodeAt28278Len46(), new string[] { ex.Message });
             }
             return roleCollection;
         }

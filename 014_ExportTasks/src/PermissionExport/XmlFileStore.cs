@@ -38,7 +38,7 @@ namespace PermissionExport
             }
             catch (Exception ex)
             {
-                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadTextAt1464Length46(), StringTable.ReadTextAt452Length18(), new string[] { ex.Message });
+                Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.ReadTextAt1464Length46(), StringTable.ReadTextAt452Length18(), new string[] { ex.Message });
             }
             finally
             {

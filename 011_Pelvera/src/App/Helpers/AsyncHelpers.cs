@@ -42,7 +42,7 @@ namespace App.Helpers
                     {
                         if (completion.ReissueAttemptCount <= 4 && retryAction != null)
                         {
-                            LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ezh(), ResourceStrings.ezl(), new string[] { ResourceStrings.ezm(), args.Error.Message });
+                            LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ezh(), ResourceStrings.ezl(), new string[] { ResourceStrings.ezm(), args.Error.Message });
 
                             completion.ReissueAttemptCount++;
                             // The wait grows in a straight line with the retry count: 80 s, 160 s,
@@ -81,7 +81,7 @@ namespace App.Helpers
                         else
                         {
                             completion.TrySetException(args.Error);
-                            LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ezh(), ResourceStrings.ezl(), new string[] { ResourceStrings.ezn(), args.Error?.Message ?? ResourceStrings.ezo() });
+                            LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ezh(), ResourceStrings.ezl(), new string[] { ResourceStrings.ezn(), args.Error?.Message ?? ResourceStrings.ezo() });
                         }
                     }
                 }
@@ -109,7 +109,7 @@ namespace App.Helpers
                 }
                 catch (Exception e)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ezh(), ResourceStrings.ezi(), new string[] { e.Message });
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ezh(), ResourceStrings.ezi(), new string[] { e.Message });
                 }
             }
 

@@ -53,14 +53,14 @@ namespace App.Helpers
                         if (clientRequestWrapper != null && clientRequestWrapper.Value != null)
                         {
                             clientContext.RetryQuery(clientRequestWrapper.Value);
-                            LogHost.__n11f437edcd80159c3002a383().WriteLine(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { ResourceStrings.fmk() });
+                            LogHost.GetActiveLogWriter().WriteLine(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { ResourceStrings.fmk() });
                             return;
                         }
                         else
                         {
                             // There is no captured request to resend, so this pass only counts as
                             // an attempt and the next pass runs the full query again.
-                            LogHost.__n11f437edcd80159c3002a383().WriteWarning(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { ResourceStrings.fqz() });
+                            LogHost.GetActiveLogWriter().WriteWarning(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { ResourceStrings.fqz() });
                         }
                     }
                     attempts++;
@@ -80,11 +80,11 @@ namespace App.Helpers
                             if (clientRequestWrapper != null && clientRequestWrapper.Value != null)
                             {
                                 needToRetry = true;
-                                LogHost.__n11f437edcd80159c3002a383().WriteError(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { response.StatusCode.ToString() });
+                                LogHost.GetActiveLogWriter().WriteError(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { response.StatusCode.ToString() });
                             }
                             else
                             {
-                                LogHost.__n11f437edcd80159c3002a383().WriteWarning(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { response.StatusCode.ToString(), ResourceStrings.frb() });
+                                LogHost.GetActiveLogWriter().WriteWarning(operationGuid, ResourceStrings.fqx(), ResourceStrings.fqy(), new string[] { response.StatusCode.ToString(), ResourceStrings.frb() });
                             }
 
                             string retryAfterHeader = response.GetResponseHeader(ResourceStrings.frc());

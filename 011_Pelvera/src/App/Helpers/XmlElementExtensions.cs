@@ -17,7 +17,7 @@ namespace App.Helpers
                 return element.Attributes[attributeName].Value;
 
             LogHost.__n280f089b980c4d8c15c495e0(()
-                => LogHost.__n11f437edcd80159c3002a383().WriteWarning(
+                => LogHost.GetActiveLogWriter().WriteWarning(
                     Guid.Empty,
                     ResourceStrings.eze(),
                     ResourceStrings.ezf(),

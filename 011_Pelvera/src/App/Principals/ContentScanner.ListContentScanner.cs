@@ -51,7 +51,7 @@ namespace App.Principals
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, ResourceStrings.erk(), ResourceStrings.eqm(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty, ResourceStrings.erk(), ResourceStrings.eqm(), ex.Message);
 				}
 				// Callers get null both when nothing was found and when the request failed; the
 				// failure is only logged.
@@ -82,7 +82,7 @@ namespace App.Principals
 				}
 				catch (System.Exception caughtError)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, ResourceStrings.erk(), ResourceStrings.erl(), caughtError.Message);
+					LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty, ResourceStrings.erk(), ResourceStrings.erl(), caughtError.Message);
 				}
 				return null;
 			}
@@ -97,7 +97,7 @@ namespace App.Principals
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, ResourceStrings.erk(), ResourceStrings.ejv(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty, ResourceStrings.erk(), ResourceStrings.ejv(), ex.Message);
 				}
 				// Null on any failure, including a missing node in the response.
 				return null;
@@ -123,14 +123,14 @@ namespace App.Principals
 						}
 						catch (System.Exception itemError)
 						{
-							LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.esc(), itemError.Message);
+							LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.esc(), itemError.Message);
 						}
 					}
 					return views;
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.esc(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.esc(), ex.Message);
 				}
 				return views;
 			}
@@ -145,7 +145,7 @@ namespace App.Principals
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.esb(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.esb(), ex.Message);
 				}
 			}
 			public void LoadProperties(System.Xml.XPath.XPathNavigator propertiesNavigator)
@@ -220,14 +220,14 @@ namespace App.Principals
 							}
 							catch (System.Exception itemError)
 							{
-								LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ejy(), itemError.Message);
+								LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ejy(), itemError.Message);
 							}
 						}
 					}
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ejy(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ejy(), ex.Message);
 				}
 			}
 			protected internal override async System.Threading.Tasks.Task GetItemsAsync(Func<FolderItem, System.Threading.Tasks.Task<bool>> action)
@@ -251,7 +251,7 @@ namespace App.Principals
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty, ResourceStrings.erq(), ResourceStrings.ers(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty, ResourceStrings.erq(), ResourceStrings.ers(), ex.Message);
 				}
 			}
 			protected internal override async System.Threading.Tasks.Task UpdateChoiceFieldAsync(FieldDefinition field, string formDigest)
@@ -288,12 +288,12 @@ namespace App.Principals
 					}
 					catch (System.Exception ex)
 					{
-						LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ekb(), ex.Message);
+						LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ekb(), ex.Message);
 					}
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty, ResourceStrings.ekr(), ResourceStrings.eks(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty, ResourceStrings.ekr(), ResourceStrings.eks(), ex.Message);
 				}
 			}
 			protected override System.Threading.Tasks.Task<Pelvera.SharePoint.Core.SPListTemplateType> GetBaseTemplateAsync()
@@ -315,7 +315,7 @@ namespace App.Principals
 				}
 				catch (System.Exception ex)
 				{
-					LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ekb(), ex.Message);
+					LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty, ResourceStrings.eka(), ResourceStrings.ekb(), ex.Message);
 				}
 				return null;
 			}

@@ -239,7 +239,7 @@ namespace App.Principals
                                                         // filter. Execution then falls through, so the raw
                                                         // value is still added with a null display value.
                                                         caughtError = ex;
-                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty,
+                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty,
                                                             ResourceStrings.epk(), ResourceStrings.esx(), new string[]
                                                             {
                                                                 itemMatcher.targetTitle, itemMatcher.titleState.titleFilter,
@@ -299,7 +299,7 @@ namespace App.Principals
                                                     catch (Exception ex)
                                                     {
                                                         messageError = ex;
-                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty,
+                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty,
                                                             ResourceStrings.epk(), ResourceStrings.etc(), new string[]
                                                             {
                                                                 ResourceStrings.etd(), ResourceStrings.ete(),
@@ -356,7 +356,7 @@ namespace App.Principals
                                                     catch (Exception ex)
                                                     {
                                                         pairError = ex;
-                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty,
+                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty,
                                                             ResourceStrings.epk(), ResourceStrings.etg(), new string[]
                                                             {
                                                                 ResourceStrings.eth(),
@@ -413,7 +413,7 @@ namespace App.Principals
                                                                     catch (Exception ex)
                                                                     {
                                                                         firstError = ex;
-                                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(
+                                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(
                                                                             Guid.Empty, ResourceStrings.epk(), ResourceStrings.etg(),
                                                                             new string[]
                                                                             {
@@ -448,7 +448,7 @@ namespace App.Principals
                                                     catch (Exception ex)
                                                     {
                                                         secondError = ex;
-                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty,
+                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty,
                                                             ResourceStrings.epk(), ResourceStrings.etg(), new string[]
                                                             {
                                                                 ResourceStrings.etj(),
@@ -620,7 +620,7 @@ namespace App.Principals
                                                     catch (Exception ex)
                                                     {
                                                         itemError = ex;
-                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty,
+                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty,
                                                             ResourceStrings.epk(), ResourceStrings.etn(), new string[]
                                                             {
                                                                 itemMatcher.titleState.titleFilter, itemError
@@ -684,7 +684,7 @@ namespace App.Principals
                                                     catch (Exception ex)
                                                     {
                                                         firstFailure = ex;
-                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty,
+                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty,
                                                             ResourceStrings.epk(), ResourceStrings.fxj(), new string[]
                                                             {
                                                                 itemMatcher.titleState.titleFilter,
@@ -715,7 +715,7 @@ namespace App.Principals
                                                     catch (Exception ex)
                                                     {
                                                         secondFailure = ex;
-                                                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty,
+                                                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty,
                                                             ResourceStrings.epk(), ResourceStrings.eto(), new string[]
                                                             {
                                                                 itemMatcher.titleState.titleFilter,
@@ -731,7 +731,7 @@ namespace App.Principals
                                             catch (Exception ex)
                                             {
                                                 thirdFailure = ex;
-                                                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty,
+                                                Diagnostics2.LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty,
                                                     ResourceStrings.epk(), ResourceStrings.etp(),
                                                     new string[] {titleState.titleFilter, thirdFailure.Message});
                                             }
@@ -781,7 +781,7 @@ namespace App.Principals
                             // container element, is logged and ends the run normally. It does not
                             // fault the task.
                             lastError = ex;
-                            Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.epk(),
+                            Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.epk(),
                                 ResourceStrings.etq(), new string[] {titleState.titleFilter, lastError.Message});
                         }
                     }

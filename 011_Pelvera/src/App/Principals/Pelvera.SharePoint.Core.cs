@@ -18,7 +18,7 @@ public async Task<DateTime> GetServerTimeAsync() {
 		return navigator.SelectSingleNode(ResourceStrings.fmf(), DefaultNamespaces).ValueAsDateTime;
 		}
 	catch (Exception error) {
-		LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmg(), new string[]{error.Message});
+		LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmg(), new string[]{error.Message});
 		}
 	return default(DateTime);
 }
@@ -57,13 +57,13 @@ public async Task GetUserProfilesAsync(Action<UserProfile> onProfileFound) {
 						// Profiles whose account name lacks the configured text (case-insensitive)
 						// are logged and skipped rather than passed to the callback.
 						if (accountName.IndexOf(ResourceStrings.fmb(), StringComparison.InvariantCultureIgnoreCase) == -1) {
-							LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{ResourceStrings.fmd(), userName, accountName, sipAddress, userProfileId});
+							LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{ResourceStrings.fmd(), userName, accountName, sipAddress, userProfileId});
 							continue;
 							}
 						onProfileFound(new UserProfile(userName, accountName, sipAddress, userProfileId));
 						}
 					catch (Exception itemError) {
-						LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{ResourceStrings.fme(), Options.fwf, pageUrl, itemError.Message});
+						LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{ResourceStrings.fme(), Options.fwf, pageUrl, itemError.Message});
 						}
 					}
 				}
@@ -72,13 +72,13 @@ public async Task GetUserProfilesAsync(Action<UserProfile> onProfileFound) {
 				// past it; totalCount keeps its last value, so if the very first page fails it is
 				// still -1 and the loop ends.
 				offset += pageSize;
-				LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{Options.fwf, pageUrl, pageError.Message});
+				LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{Options.fwf, pageUrl, pageError.Message});
 				}
 			}
 		while (totalCount > 0 && offset < resultLimit);
 		}
 	catch (Exception fatalError) {
-		LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{Options.fwf, fatalError.Message});
+		LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fmc(), new string[]{Options.fwf, fatalError.Message});
 		}
 }
 public static async Task<SharePointClient> ConnectAsync(string siteUrl, Pelvera.SharePoint.Core.SPAuthenticationMode authMode, HttpClientHandler handler) {

@@ -173,7 +173,7 @@ namespace App.Principals
                 {
                     // Any failure is logged and swallowed, so fields read before the failing one
                     // stay assigned and the rest keep their old values.
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.eux(), ResourceStrings.eun(), new string[]
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.eux(), ResourceStrings.eun(), new string[]
                     {
                     ex.Message
                     });
@@ -470,7 +470,7 @@ namespace App.Principals
                             // faulted task, so callers only ever see a boolean.
                             this.lastError = ex;
                             this.succeeded = false;
-                            LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.eux(), ResourceStrings.evq(), new string[]
+                            LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.eux(), ResourceStrings.evq(), new string[]
                             {
                             this.lastError.Message
                             });

@@ -172,7 +172,7 @@ namespace App.Principals
             catch (System.Exception ex)
             {
                 // The query built before the failure is still returned.
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eiy(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eiy(), ex.Message);
             }
 
             return query.ToString();
@@ -273,7 +273,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eik(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eik(), ex.Message);
             }
 
             return query.ToString();
@@ -429,12 +429,12 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383()
+                Diagnostics2.LogHost.GetActiveLogWriter()
                     .WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eie(), ex.Message);
             }
 
             // Logged even after an exception, so the log shows the partial query that is returned.
-            Diagnostics2.LogHost.__n11f437edcd80159c3002a383()
+            Diagnostics2.LogHost.GetActiveLogWriter()
                 .WriteLine(new System.Guid(), ResourceStrings.efz(), ResourceStrings.eie(), query.ToString());
 
             return query.ToString();
@@ -479,7 +479,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.egk(), ResourceStrings.egp(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.egk(), ResourceStrings.egp(), ex.Message);
             }
 
             return result.ToString();
@@ -582,7 +582,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ehf(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ehf(), ex.Message);
             }
 
             return entry;
@@ -642,7 +642,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.egp(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.egp(), ex.Message);
             }
 
             return result.ToString();
@@ -675,7 +675,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(),
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(),
                     ResourceStrings.egk(), ResourceStrings.egl(), ex.Message);
             }
 
@@ -805,7 +805,7 @@ namespace App.Principals
             }
             catch (System.Exception ex)
             {
-                Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ega(), ex.Message);
+                Diagnostics2.LogHost.GetActiveLogWriter().WriteError(new System.Guid(), ResourceStrings.efz(), ResourceStrings.ega(), ex.Message);
             }
 
             return entry;

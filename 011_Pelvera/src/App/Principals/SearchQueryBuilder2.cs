@@ -110,7 +110,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.fez(), ResourceStrings.een(), new[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.fez(), ResourceStrings.een(), new[] { ex.Message });
                 }
             }
 
@@ -209,7 +209,7 @@ namespace App.Principals
                 }
                 catch (Exception exp)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.eno(),
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.eno(),
                         ResourceStrings.ene(), new[] { owner.vb.ToString(),
                         exp.Message });
                 }
@@ -235,7 +235,7 @@ namespace App.Principals
                 }
                 catch (Exception exception)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.fev(),
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.fev(),
                         ResourceStrings.few(), new[] { ResourceStrings.fex(),
                         exception.Message });
                 }
@@ -247,7 +247,7 @@ namespace App.Principals
                 }
                 catch (Exception exception)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.fev(),
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.fev(),
                         ResourceStrings.few(), new[] { ResourceStrings.fey(),
                         exception.Message });
                 }
@@ -370,7 +370,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(), ResourceStrings.een(), new[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(), ResourceStrings.een(), new[] { ex.Message });
                 }
             }
 
@@ -402,7 +402,7 @@ namespace App.Principals
                 }
                 catch (Exception exp)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.end(),
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.end(),
                         ResourceStrings.ene(), new[] { owner.vb.ToString(),
                         exp.Message });
                 }
@@ -421,24 +421,24 @@ namespace App.Principals
                     // A null response throws here, and the exception is caught and logged by the
                     // outer handler.
                     if (responsexml.Contains(ResourceStrings.emh()))
-                        LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.emi(),
+                        LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.emi(),
                             ResourceStrings.emj(), new[] { ResourceStrings.emh(),
                             responsexml });
                     else if (responsexml.Contains(ResourceStrings.emk()))
-                        LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.emi(),
+                        LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.emi(),
                             ResourceStrings.emj(), new[] { ResourceStrings.emk(),
                             responsexml });
                     else if (responsexml.Contains(ResourceStrings.eml()))
-                        LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.emi(),
+                        LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.emi(),
                             ResourceStrings.emj(), new[] { ResourceStrings.eml(),
                             responsexml });
                     else if (responsexml.Contains(ResourceStrings.emm()))
-                        LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.emi(),
+                        LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.emi(),
                             ResourceStrings.emj(), new[] { ResourceStrings.emm(),
                             responsexml });
                     else if (responsexml.Contains(ResourceStrings.emn()))
                     {
-                        LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.emi(),
+                        LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.emi(),
                             ResourceStrings.emj(), new[] { ResourceStrings.emn(),
                             responsexml });
 
@@ -448,13 +448,13 @@ namespace App.Principals
                         doc.LoadXml(ResourceStrings.emo() + responsexml);
                         var element = doc.GetElementsByTagName(ResourceStrings.emp());
                         if (element.Count > 0)
-                            LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.emi(),
+                            LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.emi(),
                                 ResourceStrings.emj(), new[] { element.ToString() });
 
                     }
                     else if (responsexml.Contains(ResourceStrings.fxi()))
                     {
-                        LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.emi(),
+                        LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.emi(),
                             ResourceStrings.emj(), new[] { ResourceStrings.fxi(),
                             responsexml });
                     }
@@ -523,7 +523,7 @@ namespace App.Principals
                                                 }
                                                 catch (Exception exception)
                                                 {
-                                                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(),
+                                                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(),
                                                         ResourceStrings.emj(), new[] { ResourceStrings.emw(),
                                                         date, exception.Message });
                                                 }
@@ -534,7 +534,7 @@ namespace App.Principals
                                                 }
                                                 catch (Exception exception)
                                                 {
-                                                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(),
+                                                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(),
                                                         ResourceStrings.emj(), new[] { ResourceStrings.emx(),
                                                         date, exception.Message });
                                                 }
@@ -557,7 +557,7 @@ namespace App.Principals
                                                 }
                                                 catch (Exception exception)
                                                 {
-                                                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(),
+                                                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(),
                                                         ResourceStrings.emj(), new[] { ResourceStrings.emz(),
                                                         date, exception.Message });
                                                 }
@@ -568,7 +568,7 @@ namespace App.Principals
                                                 }
                                                 catch (Exception exception)
                                                 {
-                                                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(),
+                                                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(),
                                                         ResourceStrings.emj(), new[] { ResourceStrings.ena(),
                                                         date, exception.Message });
                                                 }
@@ -593,7 +593,7 @@ namespace App.Principals
                                     }
                                     catch (Exception exp)
                                     {
-                                        LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(),
+                                        LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(),
                                             ResourceStrings.emj(), new[] { ResourceStrings.enb(),
                                             exp.Message });
                                     }
@@ -611,7 +611,7 @@ namespace App.Principals
                         }
                         catch (Exception exp)
                         {
-                            LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(),
+                            LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(),
                                 ResourceStrings.emj(), new[] { ResourceStrings.enc(),
                                 exp.Message });
                         }
@@ -619,7 +619,7 @@ namespace App.Principals
                 }
                 catch (Exception exp)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.emi(),
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.emi(),
                         ResourceStrings.emj(), new[] { exp.Message });
                 }
             }

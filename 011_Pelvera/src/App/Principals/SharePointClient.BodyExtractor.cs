@@ -83,7 +83,7 @@ namespace App.Principals
                         // completes with an empty message. The body is logged only when it has
                         // visible text.
                         error = ex;
-                        LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fnv(), new string[] { string.IsNullOrWhiteSpace(urlLogger.url) ? string.Empty : urlLogger.url, error.Message });
+                        LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fnv(), new string[] { string.IsNullOrWhiteSpace(urlLogger.url) ? string.Empty : urlLogger.url, error.Message });
                     }
                 }
                 catch (Exception ex)
@@ -130,12 +130,12 @@ namespace App.Principals
                         // A JSON parse failure is logged but not returned; control falls through
                         // to the XML attempt.
                         jsonError = ex;
-                        LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fnv(), new string[] { ResourceStrings.fnw(), urlLogger.url, jsonError.Message });
+                        LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fnv(), new string[] { ResourceStrings.fnw(), urlLogger.url, jsonError.Message });
                     }
                     catch (Exception ex)
                     {
                         exception = ex;
-                        LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fnv(), new string[] { ResourceStrings.fnx(), urlLogger.url, exception.Message });
+                        LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.fnv(), new string[] { ResourceStrings.fnx(), urlLogger.url, exception.Message });
                     }
                 }
 

@@ -135,7 +135,7 @@ namespace App.Principals
                 bool succeeded = false;
                 try
                 {
-                    if (Session.ApiHandlerType2 == WebApiHandlerType.Soap) LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.eyl() });
+                    if (Session.ApiHandlerType2 == WebApiHandlerType.Soap) LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.eyl() });
 
                     string relativeUrl = await GetServerRelativeUrlAsync(Session.BaseAddress.AbsoluteUri);
 
@@ -166,7 +166,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
                 }
 
                 return succeeded;
@@ -182,14 +182,14 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.eyj(), ResourceStrings.eyk(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteError(Guid.Empty, ResourceStrings.eyj(), ResourceStrings.eyk(), new string[] { ex.Message });
                 }
                 // Reached only after a logged failure, so callers of LazyContext must handle a
                 // null directory.
                 return null;
             }
 
-            private void ReportBaseAddressChange() => LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.fpv(), Session.BaseAddress.ToString(), Web.Url });
+            private void ReportBaseAddressChange() => LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ResourceStrings.fpv(), Session.BaseAddress.ToString(), Web.Url });
         }
 
         private sealed partial class DefaultSiteContext : Backend
@@ -259,7 +259,7 @@ namespace App.Principals
                         }
                         else
                         {
-                            LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { state.ResolvedUrl, response.StatusCode.ToString(), response.ReasonPhrase });
+                            LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { state.ResolvedUrl, response.StatusCode.ToString(), response.ReasonPhrase });
 
                             // Unauthorized is terminal here but not in GetServerRelativeUrlAsync,
                             // which keeps walking up on every non-success status.
@@ -310,7 +310,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
                 }
 
                 return succeeded;
@@ -379,7 +379,7 @@ namespace App.Principals
                             }
                             else
                             {
-                                LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { request.PageUrl, response.StatusCode.ToString() });
+                                LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { request.PageUrl, response.StatusCode.ToString() });
 
                                 if (!TryGetParentUrl(request.PageUrl, out request.PageUrl)) break;
                             }
@@ -389,7 +389,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.ejo(), new string[] { ex.Message });
                 }
 
                 // Null means no ancestor address produced a value, or an exception was logged.
@@ -424,7 +424,7 @@ namespace App.Principals
                 }
                 catch (Exception ex)
                 {
-                    LogHost.__n11f437edcd80159c3002a383().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.exz(), new string[] { ex.Message });
+                    LogHost.GetActiveLogWriter().WriteLine(Guid.Empty, ResourceStrings.ћ(), ResourceStrings.exz(), new string[] { ex.Message });
                 }
 
                 return supported;
@@ -439,7 +439,7 @@ namespace App.Principals
                 public UrlState UrlHolder;
                 public string ResponseBody;
 
-                internal void LogFetchWarning() => LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { UrlHolder.ResolvedUrl, ResponseBody });
+                internal void LogFetchWarning() => LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.eyi(), new string[] { UrlHolder.ResolvedUrl, ResponseBody });
             }
             sealed internal class PageRequest
             {
@@ -450,7 +450,7 @@ namespace App.Principals
                 public PageRequest PageHolder;
                 public string WarningDetail;
 
-                internal void LogWarning() => LogHost.__n11f437edcd80159c3002a383().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { PageHolder.PageUrl, WarningDetail });
+                internal void LogWarning() => LogHost.GetActiveLogWriter().WriteWarning(Guid.Empty, ResourceStrings.eyd(), ResourceStrings.ers(), new string[] { PageHolder.PageUrl, WarningDetail });
             }
         }
 

@@ -213,7 +213,7 @@ namespace App.Principals
                 catch (System.Exception e)
                 {
                     
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteLine(System.Guid.Empty,ResourceStrings.fcq(), ResourceStrings.elz(), e.Message);
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteLine(System.Guid.Empty,ResourceStrings.fcq(), ResourceStrings.elz(), e.Message);
                     
                 }
             return System.Threading.Tasks.Task.FromResult(string.Empty);
@@ -262,7 +262,7 @@ namespace App.Principals
                     }
                     else
                     {
-                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteWarning(System.Guid.Empty,
+                        Diagnostics2.LogHost.GetActiveLogWriter().WriteWarning(System.Guid.Empty,
                             owner.ParentWeb.Url,
                             owner.ParentWeb.ServerRelativeUrl, owner.ParentList.Path,
                             owner.ParentList.Id.ToString());
@@ -270,7 +270,7 @@ namespace App.Principals
                 }
                 catch (System.Exception e)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty,ResourceStrings.emd(),
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty,ResourceStrings.emd(),
                         ResourceStrings.ejf(), e.Message);
                 }
                 return fieldNames;
@@ -372,7 +372,7 @@ namespace App.Principals
                 }
                 catch (System.Exception e)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty,ResourceStrings.eje(),
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty,ResourceStrings.eje(),
                         ResourceStrings.elz(), e.Message);
                 }
                 return query;
@@ -431,7 +431,7 @@ namespace App.Principals
                 }
                 catch (System.Exception e)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty,ResourceStrings.els(),
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty,ResourceStrings.els(),
                         ResourceStrings.ejf(), e.Message);
                 }
 
@@ -458,7 +458,7 @@ namespace App.Principals
                 }
                 catch (System.Exception e)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty,ResourceStrings.els(),
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(System.Guid.Empty,ResourceStrings.els(),
                         ResourceStrings.ejo(), e.Message);
                 }
             }

@@ -105,7 +105,7 @@ namespace App.Principals
                                 }
                                 catch (Exception itemsError)
                                 {
-                                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(owner.Id, Resources.ResourceStrings.eka(), Resources.ResourceStrings.eqk(), new string[]
+                                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(owner.Id, Resources.ResourceStrings.eka(), Resources.ResourceStrings.eqk(), new string[]
                                     {
                                         owner.ApiHandler.fwf,
                                         itemsError.Message
@@ -116,7 +116,7 @@ namespace App.Principals
                     }
                     catch (Exception listError)
                     {
-                        Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(owner.Id, Resources.ResourceStrings.eka(), Resources.ResourceStrings.eql(), new string[]
+                        Diagnostics2.LogHost.GetActiveLogWriter().WriteError(owner.Id, Resources.ResourceStrings.eka(), Resources.ResourceStrings.eql(), new string[]
                         {
                             owner.ApiHandler.fwf,
                             listError.Message
@@ -125,7 +125,7 @@ namespace App.Principals
                 }
                 catch (Exception loadError)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(owner.Id, Resources.ResourceStrings.eje(), Resources.ResourceStrings.eqm(), new string[]
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(owner.Id, Resources.ResourceStrings.eje(), Resources.ResourceStrings.eqm(), new string[]
                     {
                         owner.ApiHandler.fwf,
                         loadError.Message
@@ -180,7 +180,7 @@ namespace App.Principals
                 }
                 catch (Exception loadError)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.ejf(), new string[]
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.ejf(), new string[]
                     {
                         loadError.Message
                     });
@@ -231,7 +231,7 @@ namespace App.Principals
                 }
                 catch (Exception viewsError)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.eqe(), new string[]
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.eqe(), new string[]
                     {
                         viewsError.Message
                     });
@@ -267,7 +267,7 @@ namespace App.Principals
                 }
                 catch (Exception loadError)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.ejo(), new string[]
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.ejo(), new string[]
                     {
                         loadError.Message
                     });
@@ -297,7 +297,7 @@ namespace App.Principals
                 }
                 catch (Exception loadError)
                 {
-                    Diagnostics2.LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.ejo(), new string[]
+                    Diagnostics2.LogHost.GetActiveLogWriter().WriteError(Guid.Empty, Resources.ResourceStrings.eje(), Resources.ResourceStrings.ejo(), new string[]
                     {
                         loadError.Message
                     });

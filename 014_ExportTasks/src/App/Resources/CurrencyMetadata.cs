@@ -41,7 +41,7 @@ namespace App.Resources
                     result = value;
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt33318Len40(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt33318Len40(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
             return result;
         }
     }

@@ -17,7 +17,7 @@ namespace App.Resources
             {
                 return MapFormatCode(DefaultValue, customFormat.customFormat);
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt7054Len38(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt7054Len38(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
             return DefaultValue;
         }
 
@@ -88,7 +88,7 @@ namespace App.Resources
                     }
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt7054Len38(), StringTable.DecodeAt1728Len30(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt7054Len38(), StringTable.DecodeAt1728Len30(), new string[] { ex.Message }); }
             return value;
         }
     }

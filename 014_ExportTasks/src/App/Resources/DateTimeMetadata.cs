@@ -67,7 +67,7 @@ namespace App.Resources
                 // unconverted date is returned.
                 return TimeZoneInfo.ConvertTimeFromUtc(date, zone);
             }
-            catch (System.Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt32424Len40(), new string[] { StringTable.DecodeAt20586Len32(), ex.Message }); }
+            catch (System.Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt32424Len40(), new string[] { StringTable.DecodeAt20586Len32(), ex.Message }); }
             return date;
         }
     }

@@ -30,7 +30,7 @@ namespace App.Resources
                 }
                 return ReplaceTokens(position.ToString(), value, customFormat.customFormat);
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt35440Len36(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt35440Len36(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
             return DefaultValue;
         }
 
@@ -51,7 +51,7 @@ namespace App.Resources
                     format = format.Replace(StringTable.ReadText306(), value);
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt35440Len36(), StringTable.DecodeAt33876Len28(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt35440Len36(), StringTable.DecodeAt33876Len28(), new string[] { ex.Message }); }
             return format;
         }
     }

@@ -31,7 +31,7 @@ namespace App.Resources
                     return Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(Field.__nc7f9c0771b0438e0da885fae()[index]);
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt30648Len50(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt30648Len50(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
             return DefaultValue;
         }
     }

@@ -41,7 +41,7 @@ namespace App.Resources
                     return value;
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
             return DefaultValue;
         }
 
@@ -75,7 +75,7 @@ namespace App.Resources
                     return value;
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt1252Len44(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
             return DefaultValue;
         }
     }

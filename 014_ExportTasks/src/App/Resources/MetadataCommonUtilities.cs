@@ -112,7 +112,7 @@ namespace App.Resources
             {
                 // Any failure while building a specific resolver falls through to
                 // PassThroughMetadata, so that column is exported with its default rendering.
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(taskId, headerHandler.GetInternalName(), StringTable.DecodeAt24388Len40(), new string[] { StringTable.DecodeAt23328Len28(), exc2.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(taskId, headerHandler.GetInternalName(), StringTable.DecodeAt24388Len40(), new string[] { StringTable.DecodeAt23328Len28(), exc2.Message });
             }
             return new PassThroughMetadata(headerHandler, defaultValue, taskId);
         }
@@ -187,7 +187,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19840Len30(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19840Len30(), new string[] { exc.Message });
             }
             return result;
         }
@@ -241,7 +241,7 @@ namespace App.Resources
                 }
                 catch (Exception exc)
                 {
-                    DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19068Len50(), new string[] { sampleString, exc.Message });
+                    DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt24388Len40(), StringTable.DecodeAt19068Len50(), new string[] { sampleString, exc.Message });
                 }
             }
             // This flushes a segment still held in the builder after the last piece, so the final
@@ -290,7 +290,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -313,7 +313,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             return DefaultValue;
         }
@@ -339,7 +339,7 @@ namespace App.Resources
                     }
                     catch (Exception exc2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt17244Len36(), exc2.Message });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt18166Len46(), new string[] { StringTable.DecodeAt17244Len36(), exc2.Message });
                     }
                 }
             }
@@ -376,7 +376,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -402,7 +402,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt16730Len42(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             return DefaultValue;
         }
@@ -434,7 +434,7 @@ namespace App.Resources
                     }
                     catch (Exception exc2)
                     {
-                        DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, StringTable.DecodeAt16730Len42(), StringTable.DecodeAt5336Len22(), new string[] { Field.GetInternalName(), exc2.Message });
+                        DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, StringTable.DecodeAt16730Len42(), StringTable.DecodeAt5336Len22(), new string[] { Field.GetInternalName(), exc2.Message });
                     }
                 }
             }
@@ -461,7 +461,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt15704Len32(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt15704Len32(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -485,7 +485,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1972Len14(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1972Len14(), new string[] { exc.Message });
             }
             return result;
         }
@@ -522,7 +522,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1692Len36(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt15704Len32(), StringTable.DecodeAt1692Len36(), new string[] { exc.Message });
             }
             return new string(array, 0, num);
         }
@@ -574,7 +574,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt11974Len36(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt11974Len36(), new string[] { StringTable.DecodeAt356Len46(), exc.Message });
             }
             // This is reached when the value parses as neither an int nor a double, or when an
             // exception occurs. In those cases the export text is empty rather than the raw value.
@@ -610,7 +610,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt10916Len50(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt10916Len50(), new string[] { StringTable.DecodeAt1042Len22(), exc.Message });
             }
             return DefaultValue;
         }
@@ -630,7 +630,7 @@ namespace App.Resources
             }
             catch (Exception exc)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.DecodeAt10916Len50(), StringTable.DecodeAt10218Len28(), new string[] { exc.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.DecodeAt10916Len50(), StringTable.DecodeAt10218Len28(), new string[] { exc.Message });
             }
             return customFormat;
         }

@@ -24,7 +24,7 @@ namespace App.Resources
                     result = result + formatted + StringTable.DecodeAt8610Len2();
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt27632Len46(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt27632Len46(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
 
             // TrimEnd only removes ';' characters. This works only if the separator ends in ';',
             // and any ';' at the end of the last value is removed too.
@@ -41,7 +41,7 @@ namespace App.Resources
                     result = result + pair.Value + StringTable.DecodeAt8610Len2();
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt27632Len46(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt27632Len46(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
             return result = result.TrimEnd(';');
         }
 
@@ -75,7 +75,7 @@ namespace App.Resources
                     }
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt27632Len46(), new string[] { StringTable.DecodeAt26808Len56(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt27632Len46(), new string[] { StringTable.DecodeAt26808Len56(), ex.Message }); }
             return pairs;
         }
     }

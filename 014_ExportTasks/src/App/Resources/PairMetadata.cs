@@ -23,7 +23,7 @@ namespace App.Resources
                 var value = SplitPair(ref key);
                 return ReplacePlaceholders(key, value, customFormat.customFormat);
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt29730Len36(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt29730Len36(), new string[] { StringTable.DecodeAt1042Len22(), ex.Message }); }
             return DefaultValue;
         }
 
@@ -35,7 +35,7 @@ namespace App.Resources
 
                 return SplitPair(ref key);
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt29730Len36(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt29730Len36(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
             return DefaultValue;
         }
 
@@ -50,7 +50,7 @@ namespace App.Resources
                     return parts[1].Trim('#');
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt29730Len36(), new string[] { StringTable.DecodeAt28966Len28(), ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt29730Len36(), new string[] { StringTable.DecodeAt28966Len28(), ex.Message }); }
             return DefaultValue;
         }
 
@@ -71,7 +71,7 @@ namespace App.Resources
                     format = format.Replace(StringTable.ReadText306(), value);
                 }
             }
-            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(System.Guid.Empty, StringTable.DecodeAt29730Len36(), StringTable.DecodeAt28346Len44(), new string[] { ex.Message }); }
+            catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt29730Len36(), StringTable.DecodeAt28346Len44(), new string[] { ex.Message }); }
 
             return format;
         }

@@ -44,7 +44,7 @@ namespace App.Sharepoint.Export
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.Д(), StringTable.З(), new string[] { exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.Д(), StringTable.З(), new string[] { exception.Message });
             }
         }
 
@@ -65,7 +65,7 @@ namespace App.Sharepoint.Export
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.Д(), StringTable.Ж(), new string[] { exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.Д(), StringTable.Ж(), new string[] { exception.Message });
             }
         }
 
@@ -80,7 +80,7 @@ namespace App.Sharepoint.Export
             }
             catch (Exception exception)
             {
-                DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.Д(), StringTable.Е(), new string[] { exception.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(Guid.Empty, StringTable.Д(), StringTable.Е(), new string[] { exception.Message });
             }
         }
     }
