@@ -91,9 +91,9 @@ namespace Pelvera.XPlica.Exporting
         }
 
         // A metadata value set on the object before it is saved (032's SetMetadataValue); returns the warning text.
-        public static string __n0dbb4f2970696647f5a04bd4(this SPFolder folder, string internalName, string value) => folder.SetMetadataValue(internalName, value);
-        public static string __n0dbb4f2970696647f5a04bd4(this SPFile file, string internalName, string value) => file.SetMetadataValue(internalName, value);
-        public static string __n0dbb4f2970696647f5a04bd4(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
+        public static string StageMetadataValue(this SPFolder folder, string internalName, string value) => folder.SetMetadataValue(internalName, value);
+        public static string StageMetadataValue(this SPFile file, string internalName, string value) => file.SetMetadataValue(internalName, value);
+        public static string StageMetadataValue(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
 
         // The web's server version, and its family (.ContentTypeAndApproval compares it as a number: above 1 is 2010 or later).
         public static SPVersion __nb51a80b70327edd44be69cbd(this SPWeb web) => web.Version;

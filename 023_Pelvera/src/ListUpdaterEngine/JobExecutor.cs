@@ -227,7 +227,7 @@ namespace ListUpdaterEngine
                         {
                             // The value written is er, not ey or userID. The resolved ID is used
                             // only to decide whether to write.
-                            folder.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdByField, this.er);
+                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(createdByField, this.er);
                         }
                     }
                 }
@@ -381,7 +381,7 @@ namespace ListUpdaterEngine
                         {
                             // Writes es, then returns. This is the last step, so the return only
                             // skips the end of the method.
-                            folder.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedByField, this.es);
+                            folder.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedByField, this.es);
                             return;
                         }
                     }

@@ -524,7 +524,7 @@ namespace ListUpdaterEngine
 						}
 					}
 					result = h.GetCompiledValue(@as, ref by, ref text, false);
-					e.__n0dbb4f2970696647f5a04bd4(h.GetInternalName(), by);
+					e.StageMetadataValue(h.GetInternalName(), by);
 				}
 			}
 			catch (Exception ex)
@@ -712,14 +712,14 @@ namespace ListUpdaterEngine
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute, qPBhn.ToString(b.y.afs()));
+							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, qPBhn.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
 						}
 						else
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute, hr.ToString(b.y.afs()));
+							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute, hr.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
 						}
 					}
@@ -890,7 +890,7 @@ namespace ListUpdaterEngine
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute2, hs.ToString(b.y.afs()));
+							e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, hs.ToString(b.y.afs()));
 							e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
 							// Returning here ends the method after the modified date, which is the
@@ -898,7 +898,7 @@ namespace ListUpdaterEngine
 							return;
 						}
 						gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-						e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute2, ht.ToString(b.y.afs()));
+						e.__n0e1977c003de40bf4804af25().StageMetadataValue(attribute2, ht.ToString(b.y.afs()));
 						e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
 						return;
 					}

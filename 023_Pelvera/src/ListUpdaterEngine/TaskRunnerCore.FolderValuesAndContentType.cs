@@ -335,11 +335,11 @@ namespace ListUpdaterEngine
 							{
 								gs.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.GetInternalName(), fieldValue);
+								item.StageMetadataValue(gs.bbi.GetInternalName(), fieldValue);
 
 								gs.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldValue, ref fieldText, false);
 
-								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.GetInternalName(), fieldValue);
+								item.StageMetadataValue(gs.BtwH3Z.GetInternalName(), fieldValue);
 								break;
 							}
 							else

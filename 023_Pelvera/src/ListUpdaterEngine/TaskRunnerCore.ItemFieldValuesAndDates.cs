@@ -522,14 +522,14 @@ namespace ListUpdaterEngine
                             // Utc right after. Later writes through gr therefore keep assuming
                             // UTC.
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDate.ToString(b.y.afs()));
+                            item.StageMetadataValue(createdField, createdDate.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDateUtc.ToString(b.y.afs()));
+                            item.StageMetadataValue(createdField, createdDateUtc.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
                         }
                     }
@@ -683,14 +683,14 @@ namespace ListUpdaterEngine
                         if (hq.CompareTo(DateTime.MinValue) == 0)
                         {
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, hp.ToString(b.y.afs()));
+                            item.StageMetadataValue(modifiedField, hp.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, hq.ToString(b.y.afs()));
+                            item.StageMetadataValue(modifiedField, hq.ToString(b.y.afs()));
                             item.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
                         }
                     }

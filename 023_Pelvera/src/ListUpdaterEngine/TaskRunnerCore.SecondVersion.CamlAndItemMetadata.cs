@@ -704,8 +704,8 @@ namespace ListUpdaterEngine
 					// passes the GetWeb check and a status option is selected.
 					if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && this.gl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
 					{
-						item.__n0dbb4f2970696647f5a04bd4(a.y.Υ(), this.eo.ToString());
-						item.__n0dbb4f2970696647f5a04bd4(a.y.Λ(), this.ep);
+						item.StageMetadataValue(a.y.Υ(), this.eo.ToString());
+						item.StageMetadataValue(a.y.Λ(), this.ep);
 					}
 				}
 				else

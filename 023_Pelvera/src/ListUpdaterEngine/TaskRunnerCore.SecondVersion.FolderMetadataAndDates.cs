@@ -609,7 +609,7 @@ namespace ListUpdaterEngine
                                 }
                             }
                             result = column.GetCompiledValue(value, ref importedColumnType, ref columnTypeText, false);
-                            e.__n0dbb4f2970696647f5a04bd4(column.GetInternalName(), importedColumnType);
+                            e.StageMetadataValue(column.GetInternalName(), importedColumnType);
                         }
                     }
                 }
@@ -790,13 +790,13 @@ namespace ListUpdaterEngine
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdColumn, this.qPBhn.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.qPBhn.ToString(a.y.akq()));
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
                         }
                         else
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdColumn, this.dn.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(createdColumn, this.dn.ToString(a.y.akq()));
                         }
                     }
                 }
@@ -951,13 +951,13 @@ namespace ListUpdaterEngine
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedColumn, this.dp.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dp.ToString(a.y.akq()));
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
                         }
                         else
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
-                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedColumn, this.dq.ToString(a.y.akq()));
+                            e.__n0e1977c003de40bf4804af25().StageMetadataValue(modifiedColumn, this.dq.ToString(a.y.akq()));
                         }
                     }
                 }

@@ -213,7 +213,7 @@ namespace ListUpdaterEngine
                         // createdById > 0, as in the editor block below.
                         if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
                         {
-                            itemUpdate.__n0dbb4f2970696647f5a04bd4(authorField, this.dv);
+                            itemUpdate.StageMetadataValue(authorField, this.dv);
                         }
                     }
                 }
@@ -397,7 +397,7 @@ namespace ListUpdaterEngine
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)
                         {
-                            itemUpdate.__n0dbb4f2970696647f5a04bd4(editorField, this.dw);
+                            itemUpdate.StageMetadataValue(editorField, this.dw);
                         }
                     }
                 }
@@ -605,9 +605,9 @@ namespace ListUpdaterEngine
                                     gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     // Folders write secondValue from each GetCompiledValue split, while
                                     // files write firstValue.
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), secondValue);
+                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), secondValue);
                                     gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), secondValue);
+                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), secondValue);
                                     break;
                                 }
                                 else
@@ -628,9 +628,9 @@ namespace ListUpdaterEngine
                                 if (!this.gs.Id.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.GetInternalName(), firstValue);
+                                    itemUpdate.StageMetadataValue(gq.ayd.GetInternalName(), firstValue);
                                     gq.BtwH3Z.GetCompiledValue(contentType.Id, ref firstValue, ref secondValue, false);
-                                    itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.GetInternalName(), firstValue);
+                                    itemUpdate.StageMetadataValue(gq.BtwH3Z.GetInternalName(), firstValue);
                                     break;
                                 }
                                 else

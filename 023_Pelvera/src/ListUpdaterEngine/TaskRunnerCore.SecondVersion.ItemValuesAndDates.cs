@@ -518,13 +518,13 @@ namespace ListUpdaterEngine
                         if (createdDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDate.ToString(a.y.akq()));
+                            item.StageMetadataValue(createdField, createdDate.ToString(a.y.akq()));
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(createdField, createdDateUtc.ToString(a.y.akq()));
+                            item.StageMetadataValue(createdField, createdDateUtc.ToString(a.y.akq()));
                         }
                     }
                 }
@@ -690,13 +690,13 @@ namespace ListUpdaterEngine
                         if (dm.CompareTo(DateTime.MinValue) == 0)
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, dl.ToString(a.y.akq()));
+                            item.StageMetadataValue(modifiedField, dl.ToString(a.y.akq()));
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
                         }
                         else
                         {
                             gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
-                            item.__n0dbb4f2970696647f5a04bd4(modifiedField, dm.ToString(a.y.akq()));
+                            item.StageMetadataValue(modifiedField, dm.ToString(a.y.akq()));
                         }
                     }
                 }

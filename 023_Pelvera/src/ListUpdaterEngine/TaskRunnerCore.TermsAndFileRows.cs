@@ -971,8 +971,8 @@ namespace ListUpdaterEngine
 					// and the status is not Draft.
 					if (spFile.GetWeb().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
 					{
-						spFile.__n0dbb4f2970696647f5a04bd4(b.y.к(), iu.ToString());
-						spFile.__n0dbb4f2970696647f5a04bd4(b.y.в(), iv);
+						spFile.StageMetadataValue(b.y.к(), iu.ToString());
+						spFile.StageMetadataValue(b.y.в(), iv);
 					}
 
 				}

@@ -515,7 +515,7 @@ namespace ListUpdaterEngine
                     }
                     // The value is stored under the field's GetInternalName name, so that name must be the
                     // one the item expects.
-                    item.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), fieldValue);
+                    item.StageMetadataValue(field.GetInternalName(), fieldValue);
 
                 }
 
@@ -564,7 +564,7 @@ namespace ListUpdaterEngine
                         error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
-                    item.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), fieldValue);
+                    item.StageMetadataValue(field.GetInternalName(), fieldValue);
                 }
 
 
@@ -617,7 +617,7 @@ namespace ListUpdaterEngine
 
                     // This overload passes the field object and outputValue, not fieldValue as the
                     // other two overloads do.
-                    item.__n0dbb4f2970696647f5a04bd4(field, outputValue);
+                    item.StageMetadataValue(field, outputValue);
 
                 }
 

@@ -429,8 +429,8 @@ namespace ListUpdaterEngine
                 // untouched.
                 if (item.GetWeb().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
                 {
-                    item.__n0dbb4f2970696647f5a04bd4(u.τ(), ff.ToString());
-                    item.__n0dbb4f2970696647f5a04bd4(u.μ(), fg);
+                    item.StageMetadataValue(u.τ(), ff.ToString());
+                    item.StageMetadataValue(u.μ(), fg);
                 }
             }
 

@@ -944,9 +944,9 @@ namespace ListUpdaterEngine {
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
                                 this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                document.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                 this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                document.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aiq(), contentTypeName);
@@ -992,9 +992,9 @@ namespace ListUpdaterEngine {
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
                                     this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                     this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1012,9 +1012,9 @@ namespace ListUpdaterEngine {
                                 if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
                                     this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                     this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                    file.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);
@@ -1058,9 +1058,9 @@ namespace ListUpdaterEngine {
                             if ((this.fw.Id.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
                                 this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.GetInternalName(), fieldValue);
+                                item.StageMetadataValue(this.fp.awa.GetInternalName(), fieldValue);
                                 this.fp.BtwH3Z.GetCompiledValue(contentType.Id, ref fieldName, ref fieldValue);
-                                item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.GetInternalName(), fieldValue);
+                                item.StageMetadataValue(this.fp.BtwH3Z.GetInternalName(), fieldValue);
                                 break;
                             }
                             message = string.Format(u.aik(), contentTypeName);

@@ -488,7 +488,7 @@ namespace ListUpdaterEngine {
                                     || (createdByUserId > 0))) {
                             // er carries the lookup result of whichever step last resolved the
                             // user.
-                            e.__n0dbb4f2970696647f5a04bd4(SharePointUser, this.er);
+                            e.StageMetadataValue(SharePointUser, this.er);
                         }
                     }
                 }
@@ -659,7 +659,7 @@ namespace ListUpdaterEngine {
                                     || (modifiedByUserId > 0))) {
                             // es holds the lookup result from the last step that resolved the
                             // user.
-                            e.__n0dbb4f2970696647f5a04bd4(modifiedByField, this.es);
+                            e.StageMetadataValue(modifiedByField, this.es);
                         }
                     }
                 }

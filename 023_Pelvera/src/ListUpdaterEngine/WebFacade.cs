@@ -292,8 +292,8 @@ namespace ListUpdaterEngine
                         {
                             if (isFolder)
                             {
-                                Item.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4("OverrideApprovalStatus", _ApprovalStatus.ToString());
-                                Item.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4("OverrideApprovalComments", _ApproverComments);
+                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalStatus", _ApprovalStatus.ToString());
+                                Item.__n0e1977c003de40bf4804af25().StageMetadataValue("OverrideApprovalComments", _ApproverComments);
                             }
                         }
                     }

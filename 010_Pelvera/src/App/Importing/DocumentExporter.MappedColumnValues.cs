@@ -181,7 +181,7 @@ namespace App.Importing
 							storedValue = ImportMessages.cfu() + message;
 							// The item receives the bare message, while storedValue gets the
 							// cfu-prefixed form used only in the error log.
-							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
+							file.StageMetadataValue(currentField.GetInternalName(), message);
 						}
 						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetInternalName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
@@ -202,7 +202,7 @@ namespace App.Importing
 								file.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
-							file.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
+							file.StageMetadataValue(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
@@ -236,7 +236,7 @@ namespace App.Importing
 								result = result + ImportMessages.cft();
 							}
 							storedValue = ImportMessages.cfu() + message;
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), message);
+							contentItem.StageMetadataValue(currentField.GetInternalName(), message);
 						}
 						else if (!(String.Equals(currentField.GetDisplayName(), ImportMessages.bkd(), StringComparison.InvariantCultureIgnoreCase) ||
 							String.Equals(currentField.GetDisplayName(), ImportMessages.cbp(), StringComparison.InvariantCultureIgnoreCase) ||
@@ -251,7 +251,7 @@ namespace App.Importing
 								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.GetInternalName(), System.DateTimeKind.Local);
 							}
 							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
-							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.GetInternalName(), storedValue);
+							contentItem.StageMetadataValue(currentField.GetInternalName(), storedValue);
 						}
 					}
 					catch (System.Exception ex)
@@ -572,7 +572,7 @@ namespace App.Importing
 							{
 								contentType = candidate;
 								currentTargetField.GetCompiledValue(contentType.Id, ref name, ref resolvedValue, false);
-								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
+								file.StageMetadataValue(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{
@@ -600,9 +600,9 @@ namespace App.Importing
 								// display name and the target field its id; name and resolvedValue
 								// are reused as scratch refs between the two calls.
 								currentSourceField.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.GetInternalName(), resolvedValue);
+								contentItem.StageMetadataValue(currentSourceField.GetInternalName(), resolvedValue);
 								currentTargetField.GetCompiledValue(contentType.Id, ref name, ref resolvedValue, false);
-								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.GetInternalName(), resolvedValue);
+								contentItem.StageMetadataValue(currentTargetField.GetInternalName(), resolvedValue);
 							}
 							else
 							{

@@ -676,7 +676,7 @@ namespace App.Migration
                         {
                             System.String preservedValue = targetFile.leFw1Z()[Strings.cmt()];
                             targetFile.leFw1Z().Clear();
-                            targetFile.__n0dbb4f2970696647f5a04bd4(Strings.cmt(), preservedValue);
+                            targetFile.StageMetadataValue(Strings.cmt(), preservedValue);
                             targetFile.__nb1de322261b38d327e7f44a5(false, "");
                         }
                     }

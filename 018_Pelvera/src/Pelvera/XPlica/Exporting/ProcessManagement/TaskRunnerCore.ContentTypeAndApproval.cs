@@ -292,9 +292,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+							file.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+							file.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
 						{
@@ -369,9 +369,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										file.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+										file.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{
@@ -413,9 +413,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					if (_destinationContentType != null)
 					{
 						_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+						item.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 						_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+						item.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 					}
 					if (_destinationContentType == null)
 					{
@@ -470,9 +470,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										item.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+										item.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{
@@ -516,9 +516,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
 							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+							targetFolder.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+							targetFolder.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 						}
 						else
 						{
@@ -578,9 +578,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.GetInternalName(), fieldText);
+										targetFolder.StageMetadataValue(_listCache.ContentTypeField.GetInternalName(), fieldText);
 										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.Id, ref fieldValue, ref fieldText, false);
-										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
+										targetFolder.StageMetadataValue(_listCache.ContentTypeIDField.GetInternalName(), fieldText);
 									}
 									else
 									{

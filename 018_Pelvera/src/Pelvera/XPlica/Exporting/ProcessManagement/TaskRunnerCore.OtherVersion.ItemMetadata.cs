@@ -636,7 +636,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 if (IsRomWSAccessible)
                 {
-                    listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.Һ(), fr);
+                    listItem.StageMetadataValue(s8MOg.p.Һ(), fr);
 
                     if (listItem.__ncaf97de34d89f8a7e0b0c006())
                     {
@@ -879,7 +879,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // in the summary instead of as exceptions.
                             message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                         }
-                        file.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
+                        file.StageMetadataValue(field.GetInternalName(), storedValue);
                     }
                 }
             }
@@ -937,11 +937,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // value is written.
                     if (dv.__n44743630dc4ac83e8f128480() == 1)
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), storedValue);
+                        folder.StageMetadataValue(field.GetInternalName(), storedValue);
                     }
                     else
                     {
-                        folder.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
+                        folder.StageMetadataValue(field.GetInternalName(), assignedValue);
                     }
 
                 }
@@ -1041,13 +1041,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                     }
                     if (setValue)
-                        listItem.__n0dbb4f2970696647f5a04bd4(field.GetInternalName(), assignedValue);
+                        listItem.StageMetadataValue(field.GetInternalName(), assignedValue);
 
                     // Assigning the field named Ι also sets aet to fn and records fn in fr, which
                     // G6XRp and kz later use.
                     if ((field.GetInternalName() == s8MOg.p.Ι()))
                     {
-                        listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.aet(), fn);
+                        listItem.StageMetadataValue(s8MOg.p.aet(), fn);
                         fr = fn;
                     }
                 }
@@ -1113,7 +1113,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (listItem != null)
                 {
-                    listItem.__n0dbb4f2970696647f5a04bd4(s8MOg.p.aax(), value);
+                    listItem.StageMetadataValue(s8MOg.p.aax(), value);
                 }
             }
             catch (System.Exception ex)
