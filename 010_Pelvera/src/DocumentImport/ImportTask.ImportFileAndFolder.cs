@@ -157,7 +157,7 @@ namespace DocumentImport
                             }
                             else {
                                 string createdUserId = string.Empty;
-                                string createdUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
+                                string createdUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref createdUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqc(), createdUserName);
                             }
                             if (xl != null && xl.MetadataSettings.ImportFileModifiedBy && modifiedBy != Resources.Messages.doy()) {
@@ -165,7 +165,7 @@ namespace DocumentImport
                             }
                             else {
                                 string modifiedUserId = string.Empty;
-                                string modifiedUserName = parentSet.GetWeb().__nd32e3d5cfe2500e731783c59(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
+                                string modifiedUserName = parentSet.GetWeb().FindUserId(vf, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName, ref modifiedUserId);
                                 targetSource.__n1c6492379ec0332392778fe9(Resources.Messages.bqd(), modifiedUserName);
                             }
                         }

@@ -547,7 +547,7 @@ namespace DocumentImport
         private string ResolveUserId(FieldSet fieldSet, string loginName, ref string errorMessage)
         {
             string strUserInformation = Resources.Messages.doy();
-            strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(loginName, UserIDQueryType.LoginName, ref errorMessage);
+            strUserInformation = fieldSet.GetWeb().FindUserId(loginName, UserIDQueryType.LoginName, ref errorMessage);
             return strUserInformation;
         }
 
@@ -791,7 +791,7 @@ namespace DocumentImport
                     // A match always ends the loop, whether or not the lookup succeeds.
                     if (string.Equals(userMapping.Source, userName, StringComparison.InvariantCultureIgnoreCase))
                     {
-                        strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(userMapping.Destination, UserIDQueryType.LoginName, ref lookupError);
+                        strUserInformation = fieldSet.GetWeb().FindUserId(userMapping.Destination, UserIDQueryType.LoginName, ref lookupError);
                         if (strUserInformation == Resources.Messages.doy())
                         {
                             mappingMessage = Resources.Messages.chm() + userMapping.Destination + Resources.Messages.cdt();
@@ -811,7 +811,7 @@ namespace DocumentImport
                     if (userMapping.Source.Contains(Resources.Messages.chq()) && userMapping.Source.Contains(Resources.Messages.bgh()))
                     {
                         string mappedName = SplitAndBuildName(userName, userMapping.Source, userMapping.Destination);
-                        strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(mappedName, UserIDQueryType.LoginName, ref lookupError);
+                        strUserInformation = fieldSet.GetWeb().FindUserId(mappedName, UserIDQueryType.LoginName, ref lookupError);
                         if (strUserInformation == Resources.Messages.doy())
                         {
                             mappingMessage = Resources.Messages.chm() + userMapping.Destination + Resources.Messages.cdt();
@@ -856,7 +856,7 @@ namespace DocumentImport
                                 {
                                     domainUser = domainMapping.Destination + Resources.Messages.bfd() + accountName;
                                 }
-                                strUserInformation = fieldSet.GetWeb().__nd32e3d5cfe2500e731783c59(domainUser, UserIDQueryType.LoginName, ref lookupError);
+                                strUserInformation = fieldSet.GetWeb().FindUserId(domainUser, UserIDQueryType.LoginName, ref lookupError);
                                 if (strUserInformation == Resources.Messages.doy())
                                 {
                                     mappingMessage = Resources.Messages.chr() + domainUser + Resources.Messages.cdt();

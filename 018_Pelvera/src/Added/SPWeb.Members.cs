@@ -348,7 +348,7 @@ namespace Pelvera.XPlica.Exporting
             return new Dictionary<string, string> { { Constants.OUT_PARA, id } };
         }
 
-        public static string __nd32e3d5cfe2500e731783c59(this SPWeb web, string value, UserIDQueryType queryType, ref string loginName) => web.QueryUserID(value, queryType, ref loginName);
+        public static string FindUserId(this SPWeb web, string value, UserIDQueryType queryType, ref string loginName) => web.QueryUserID(value, queryType, ref loginName);
         public static string getUserNameOrUserID(this SPWeb web, string value, UserIDQueryType queryType, ref string loginName) => web.QueryUserID(value, queryType, ref loginName);
         /// <summary>The name of the user with that id on the web.</summary>
         public static string ResolveUserName(this SPWeb web, int memberId) => web.QueryUserName(memberId.ToString());

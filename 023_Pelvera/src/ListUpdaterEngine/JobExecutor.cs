@@ -62,7 +62,7 @@ namespace ListUpdaterEngine
                             break;
                         case SystemUserUpdateOptions.Specific:
                             this.fa = this.fl.Metadata.FolderCreatedBy;
-                            this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
+                            this.ey = this.fq.GetWeb().FindUserId(this.fa, UserIDQueryType.LoginName);
                             // Convert.ToInt32 throws on text that is not a number. No catch
                             // surrounds this method, so such a value stops the whole folder
                             // update.
@@ -87,7 +87,7 @@ namespace ListUpdaterEngine
                                 {
                                     errorMessage = u.aaq() + this.fl.Metadata.FolderCreatedBy + u.aar();
                                 }
-                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.fa, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().FindUserId(this.fa, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                                 if (userID <= 0)
                                 {
@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
                         // non-empty, and eg stays false, so the mapping fallbacks below still run.
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderCreatedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderCreatedBy, UserIDQueryType.LoginName);
+                            this.ey = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFolderCreatedBy, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ey);
                             if (userID <= 0)
                             {
@@ -157,7 +157,7 @@ namespace ListUpdaterEngine
                             {
                                 // A matched mapping triggers a lookup of destinationAccount.
                                 // Whatever that returns becomes userID.
-                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().FindUserId(destinationAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                             }
                             // If nothing matched, userID is whatever remained from the last
@@ -203,7 +203,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(destinationUser))
                             {
-                                this.ey = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
+                                this.ey = this.fq.GetWeb().FindUserId(destinationUser, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                             }
                             if (userID <= 0)
@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
                             break;
                         case SystemUserUpdateOptions.Specific:
                             this.modifiedByAccount = this.fl.Metadata.FolderModifiedBy;
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -266,7 +266,7 @@ namespace ListUpdaterEngine
                                 {
                                     errorMessage = u.aaq() + this.fl.Metadata.FolderModifiedBy + u.aar();
                                 }
-                                this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
+                                this.ez = this.fq.GetWeb().FindUserId(this.modifiedByAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ez);
                                 if (userID <= 0)
                                 {
@@ -278,7 +278,7 @@ namespace ListUpdaterEngine
                             break;
                         case SystemUserUpdateOptions.IncludeRunasAccount:
                             this.modifiedByAccount = folder.__n8656618e6938e81df7f94dcc();
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.modifiedByAccount, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(this.modifiedByAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -295,7 +295,7 @@ namespace ListUpdaterEngine
                     {
                         if (!string.Equals(this.dv.MetadataSettings.AlternateFolderModifiedBy, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderModifiedBy, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(this.dv.MetadataSettings.AlternateFolderModifiedBy, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -331,7 +331,7 @@ namespace ListUpdaterEngine
                             // Unlike Created By, this lookup always runs. When no user mapping
                             // matched, it looks up an empty string, and that result replaces
                             // userID.
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(destinationAccount, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {
@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
                             }
                             // This lookup runs even when no domain matched, so destinationUser may
                             // be empty. The result replaces userID.
-                            this.ez = this.fq.GetWeb().__nd32e3d5cfe2500e731783c59(destinationUser, UserIDQueryType.LoginName);
+                            this.ez = this.fq.GetWeb().FindUserId(destinationUser, UserIDQueryType.LoginName);
                             userID = Convert.ToInt32(this.ez);
                             if (userID <= 0)
                             {

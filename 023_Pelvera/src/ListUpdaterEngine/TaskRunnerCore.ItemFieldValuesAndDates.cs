@@ -257,7 +257,7 @@ namespace ListUpdaterEngine
                                                 }
                                             }
                                         }
-                                        lookupResult = gr.GetWeb().__nd32e3d5cfe2500e731783c59(mappedName, UserIDQueryType.UserName, ref userId);
+                                        lookupResult = gr.GetWeb().FindUserId(mappedName, UserIDQueryType.UserName, ref userId);
                                         // The domain fallback runs when the lookup still returns
                                         // the initial acc value or returns aeg. Otherwise the
                                         // user-mapped or raw name is kept.

@@ -38,7 +38,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.eKgRG = this.gl.Metadata.FileCreatedBy;
-                            this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             // The resolver's result is converted to an integer, and any value of
                             // zero or less counts as "user not found".
                             createdById = System.Convert.ToInt32(this.dv);
@@ -65,7 +65,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(createdByError))
                                 {
-                                    this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                    this.dv = this.gp.GetWeb().FindUserId(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                     createdById = System.Convert.ToInt32(this.dv);
                                     if (createdById <= 0)
                                     {
@@ -90,7 +90,7 @@ namespace ListUpdaterEngine
                         // steps are skipped.
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileCreatedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                            this.dv = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileCreatedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                             createdById = System.Convert.ToInt32(this.dv);
                             if (createdById <= 0)
                             {
@@ -132,7 +132,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -180,7 +180,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dv = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                this.dv = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
                                 createdById = System.Convert.ToInt32(this.dv);
                             }
                             if (createdById <= 0)
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.SpecificUser:
                             this.dx = this.gl.Metadata.FileModifiedBy;
-                            this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -263,7 +263,7 @@ namespace ListUpdaterEngine
                                 }
                                 if (string.IsNullOrEmpty(modifiedByError))
                                 {
-                                    this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                    this.dw = this.gp.GetWeb().FindUserId(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                     modifiedById = System.Convert.ToInt32(this.dw);
                                     if (modifiedById <= 0)
                                     {
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                     {
                         if (!string.Equals(this.cz.MetadataSettings.AlternateFileModifiedBy, a.y.aje(), System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                            this.dw = this.gp.GetWeb().FindUserId(this.cz.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                             modifiedById = System.Convert.ToInt32(this.dw);
                             if (modifiedById <= 0)
                             {
@@ -330,7 +330,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedUser))
                             {
-                                this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this.gp.GetWeb().FindUserId(mappedUser, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)
@@ -369,7 +369,7 @@ namespace ListUpdaterEngine
                             }
                             if (!string.IsNullOrEmpty(mappedAccount))
                             {
-                                this.dw = this.gp.GetWeb().__nd32e3d5cfe2500e731783c59(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                this.dw = this.gp.GetWeb().FindUserId(mappedAccount, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
                                 modifiedById = System.Convert.ToInt32(this.dw);
                             }
                             if (modifiedById <= 0)

@@ -234,7 +234,7 @@ namespace ListUpdaterEngine
                                         // The resolved name is checked against the site. The afd
                                         // and ajh results lead to a retry through the domain
                                         // mapping.
-                                        lookupResult = gp.GetWeb().__nd32e3d5cfe2500e731783c59(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
+                                        lookupResult = gp.GetWeb().FindUserId(userName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ToValidateUser, ref userId);
                                         if (lookupResult == a.y.afd() || lookupResult == a.y.ajh())
                                         {
                                             // This overwrites da with the domain template. Later

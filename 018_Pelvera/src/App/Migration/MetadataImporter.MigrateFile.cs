@@ -117,7 +117,7 @@ namespace App.Migration
                         // is.
                         if (!int.TryParse(listItem.PFGFDZ(), out parsedLevel))
                         {
-                            itemLevel = FieldMappingSource.GetWeb().__nd32e3d5cfe2500e731783c59(listItem.PFGFDZ(), Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref userName);
+                            itemLevel = FieldMappingSource.GetWeb().FindUserId(listItem.PFGFDZ(), Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref userName);
                         }
                         else
                         {

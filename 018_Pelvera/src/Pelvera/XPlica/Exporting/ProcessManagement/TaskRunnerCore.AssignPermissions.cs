@@ -84,7 +84,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 string userId = string.Empty;
                 // The result is compared against two status values before it is parsed. Anything
                 // else is treated as a numeric principal id.
-                string result = _destinationList.GetWeb().__nd32e3d5cfe2500e731783c59(sourceLoginName, PelveraSP.UserIDQueryType.UserOrGroup, ref userId); //getting usrId
+                string result = _destinationList.GetWeb().FindUserId(sourceLoginName, PelveraSP.UserIDQueryType.UserOrGroup, ref userId); //getting usrId
                 // The lookup failed or found nothing. The action is recorded as unsuccessful and
                 // no roles are granted for this principal.
                 if (result == CSOM15.br.aka())
@@ -441,7 +441,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             TryCreateUnAvailableGroup(sourceLoginName, ref _remarksBehindReverting);
 
             string userId = string.Empty;
-            string result = _destinationList.GetWeb().__nd32e3d5cfe2500e731783c59(sourceLoginName, PelveraSP.UserIDQueryType.UserOrGroup, ref userId); //getting usrId
+            string result = _destinationList.GetWeb().FindUserId(sourceLoginName, PelveraSP.UserIDQueryType.UserOrGroup, ref userId); //getting usrId
             // Either status value means the principal could not be resolved. The item is marked
             // unsuccessful and nothing is granted.
             if (result == CSOM15.br.aka())
