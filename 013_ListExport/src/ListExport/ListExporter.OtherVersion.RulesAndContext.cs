@@ -638,7 +638,7 @@ namespace ListExport
                 FolderUrl = folderProperty.RelativeUrl;
                 ItemUrl = folderProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                 ParentItemId = folderProperty.GetList().BYp5WZ();
-                RelativeUrl2 = folderProperty.GetList().__n3a21fcf66279c01ec0056d00();
+                RelativeUrl2 = folderProperty.GetList().GetServerRelativePath();
                 FolderDepth = CountPathDepth(RelativePath);
                 RelativePath = folderProperty.__n67ac09b0dd1dbc46bcbe3dee();
                 FolderContentType = folderProperty.wnHs5Z();

@@ -177,7 +177,7 @@ namespace ExportApi
 
         public string GetServerRelativeUrl() => GetUrl();
 
-        public string __n3a21fcf66279c01ec0056d00() => GetUrl();
+        public string GetServerRelativePath() => GetUrl();
     }
 
     public partial class ExportHooks
@@ -228,7 +228,7 @@ namespace ExportApi
         public Guid ActionId => List.ID;
 
         // The names the file tasks read the list by: its server-relative address and base type.
-        public Task<string> __n3a21fcf66279c01ec0056d00() => Task.FromResult(List.ServerRelativeUrl);
+        public Task<string> GetServerRelativePath() => Task.FromResult(List.ServerRelativeUrl);
 
         public SPBaseType __n44743630dc4ac83e8f128480() => List.BaseType;
 

@@ -85,7 +85,7 @@ namespace ExportApi
 
         public Task<string> GetUrlAsync() => Target.ServerRelativeUrl;
 
-        public Task<string> __n3a21fcf66279c01ec0056d00() => Target.ServerRelativeUrl;
+        public Task<string> GetServerRelativePath() => Target.ServerRelativeUrl;
 
         public string GetCreated() => Target.Created;
 

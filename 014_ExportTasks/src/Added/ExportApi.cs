@@ -135,7 +135,7 @@ namespace ExportApi
 
         public string BYp5WZ() => Web.Title;
 
-        public string __n3a21fcf66279c01ec0056d00() => Web.ServerRelativeUrl;
+        public string GetServerRelativePath() => Web.ServerRelativeUrl;
 
         public ExportHooks GetHooks() => new ExportHooks(Web.Context);
 

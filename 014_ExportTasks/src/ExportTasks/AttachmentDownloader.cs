@@ -227,7 +227,7 @@ namespace ExportTasks
             catch (Exception ex)
             {
                 // The error log itself blocks on an async call through .Result.
-                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.GetList().__n3a21fcf66279c01ec0056d00().Result, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.GetList().GetServerRelativePath().Result, ex.Message });
             }
         }
  

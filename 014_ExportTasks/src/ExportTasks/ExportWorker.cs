@@ -57,7 +57,7 @@ namespace ExportTasks
                     Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = zp.x4GjlZ();
                     string webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                    string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
+                    string itemPath = await zo.GetServerRelativePath();
                     // Without an item path the version is marked failed and the method returns
                     // before the SQLite record, the action log and the statistics are written, so
                     // nothing is recorded for it.
@@ -212,7 +212,7 @@ namespace ExportTasks
         {
             try
             {
-                string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
+                string itemPath = await zo.GetServerRelativePath();
                 string versionFolder = task.Context.GetVersionFolderName(zp.xWEF7());
                 bool useVersionFileName = false;
                 string versionFileName = string.Empty;
@@ -225,7 +225,7 @@ namespace ExportTasks
                 // This assumes itemPath starts with the list's root path. The rest after it,
                 // without leading or trailing '/', is the path inside the list. .Result blocks
                 // until the root path is available.
-                string relativePath = itemPath.Substring(zo.GetList().__n3a21fcf66279c01ec0056d00().Result.Length).Trim(new char[1] { '/' });
+                string relativePath = itemPath.Substring(zo.GetList().GetServerRelativePath().Result.Length).Trim(new char[1] { '/' });
                 string subFolder = string.Empty;
                 // subFolder keeps only the part before the last separator, which drops the file
                 // name. A path with no separator yields no subfolder.
@@ -245,7 +245,7 @@ namespace ExportTasks
                     int startIndex = 0;
                     if (task.ExportSettings.nDxSL.SWwCbZ != null)
                     {
-                        startIndex = task.ExportSettings.nDxSL.SWwCbZ.__n3a21fcf66279c01ec0056d00().LastIndexOf('/');
+                        startIndex = task.ExportSettings.nDxSL.SWwCbZ.GetServerRelativePath().LastIndexOf('/');
                     }
                     subFolder = itemPath.Substring(startIndex);
                     // If the trimmed path has no separator, LastIndexOf returns -1 and Substring
@@ -551,7 +551,7 @@ namespace ExportTasks
             try
             {
                 webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                itemPath = await zo.__n3a21fcf66279c01ec0056d00();
+                itemPath = await zo.GetServerRelativePath();
                 string version = zp.xWEF7();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
                 written = zo.GetHooks().__n9afca96bf8fef3caf44db30a(webUrl, relativeUrl, true, version, stream);
@@ -651,7 +651,7 @@ namespace ExportTasks
                     if (isZipped)
                     {
                         List<string> writtenEntries = task.ZipWriter.WrittenEntries;
-                        string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
+                        string itemPath = await zo.GetServerRelativePath();
                         fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.xWEF7(), ZipArchiveWriter.NormalizeEntryName(entryName));
                         fileName = fileName.Trim();
                         // The zipped alternate name takes its extension from the server file name,
@@ -660,7 +660,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.__n3a21fcf66279c01ec0056d00(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.xWEF7());
+                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.xWEF7());
                         targetPath = task.Context.GetUniqueFilePath(targetPath, folder, alternateName);
                     }
                 }

@@ -45,7 +45,7 @@ namespace ExportTasks
                         this.LogGuid, 
                         App.Resources.StringTable.ReadText312(), 
                         App.Resources.StringTable.ReadText332(), 
-                        new string[] { App.Resources.StringTable.ReadText333(), this.tf.__n75d6f53eed260574c386292f(), await this.tf.__n3a21fcf66279c01ec0056d00() }
+                        new string[] { App.Resources.StringTable.ReadText333(), this.tf.__n75d6f53eed260574c386292f(), await this.tf.GetServerRelativePath() }
                     );
                 }
                 
@@ -53,7 +53,7 @@ namespace ExportTasks
                 // derived from the folder URL.
                 this.ResultInfo.ResultNumber = 1;
                 this.Destination = this.SourceKey;
-                string folderId = await this.tf.__n3a21fcf66279c01ec0056d00();
+                string folderId = await this.tf.GetServerRelativePath();
                 this.FileKey = Converters.__n80dd726806ceb6238feabd1c.BuildKey(folderId);
                 // An empty key is recorded as a failure and counted in failedCount, but initialisation
                 // continues and the remaining fields are still filled.
@@ -65,7 +65,7 @@ namespace ExportTasks
                 }
                 
                 System.Uri siteUri = new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863());
-                string folderUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                string folderUrl = await this.tf.GetServerRelativePath();
                 this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.BuildKey(siteUri, folderUrl);
                 this.Author = ExportApi.ExportFile.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
                 System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.ItemCount);
@@ -90,7 +90,7 @@ namespace ExportTasks
 
             // A missing URL marks the item as failed but does not stop the checks. The rules below
             // still run, and true can still be returned.
-            if(string.IsNullOrEmpty(await this.tf.__n3a21fcf66279c01ec0056d00()))
+            if(string.IsNullOrEmpty(await this.tf.GetServerRelativePath()))
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
@@ -116,7 +116,7 @@ namespace ExportTasks
                     // parent's path. Its comparison form depends on the item type below: folders
                     // compare a decoded absolute URL against ObjectUrl, other items compare against
                     // the parent's own path.
-                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    string relativeWebUrl = await this.tf.GetServerRelativePath();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
@@ -138,7 +138,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        if((await this.tf.GetList().__n3a21fcf66279c01ec0056d00()) != relativeWebUrl)
+                        if((await this.tf.GetList().GetServerRelativePath()) != relativeWebUrl)
                         {
                             this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
@@ -151,7 +151,7 @@ namespace ExportTasks
 
                 if (ExportTasks.SharePointListExporter.TaskSettings.FolderMetadataRules.Count > 0)
                 {
-                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    string relativeWebUrl = await this.tf.GetServerRelativePath();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     // An item whose relative URL appears in ExtraColumnsList is excluded without
                     // any status or counter change.
@@ -269,8 +269,8 @@ namespace ExportTasks
                     )
                 );
 
-                string rootWeb = await this.tf.__n3a21fcf66279c01ec0056d00();
-                string parentWeb = await this.tf.GetList().__n3a21fcf66279c01ec0056d00();
+                string rootWeb = await this.tf.GetServerRelativePath();
+                string parentWeb = await this.tf.GetList().GetServerRelativePath();
                 
                 // Both URLs are required because the folder path is derived from their difference.
                 // A blank one fails the item before any directory is created.

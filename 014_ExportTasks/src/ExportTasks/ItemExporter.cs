@@ -363,8 +363,8 @@ namespace ExportTasks
 			string folder = string.Empty;
 			try
 			{
-				string itemUrl = (await session.__n3a21fcf66279c01ec0056d00());
-				string listUrl = (await session.GetList().__n3a21fcf66279c01ec0056d00());
+				string itemUrl = (await session.GetServerRelativePath());
+				string listUrl = (await session.GetList().GetServerRelativePath());
 				// Strips the list URL so only the path inside the list remains.
 				string relativePath = itemUrl.Replace(listUrl, "").Trim('/');
 

@@ -142,7 +142,7 @@ namespace ExportTasks
                 string hostName = referrerResolver.ResolveFromReferrer(ref location);
                 // TryAdd keeps the first name recorded for this context key, so a later resolution
                 // does not overwrite it. The statistics still take the newly resolved hostName.
-                this.combining.UrlNameMap.TryAdd(this.context.__n3a21fcf66279c01ec0056d00(), hostName);
+                this.combining.UrlNameMap.TryAdd(this.context.GetServerRelativePath(), hostName);
                 statistics.ContentType = hostName;
                 statistics.Tag = location;
                 // The action log entry is written before the statistics. The two calls have

@@ -32,7 +32,7 @@ namespace ExportTasks
 		{
 			try
 			{
-				string str = await currentList.__n3a21fcf66279c01ec0056d00();
+				string str = await currentList.GetServerRelativePath();
 				Uri baseUri = new Uri(currentList.GetWeb().__n35486bd99d56c30be7b46863());
 				Uri uri = new Uri(baseUri, str);
 				// The decoded URL is the key for Rows.Find, so the encoded and decoded forms of
@@ -156,7 +156,7 @@ namespace ExportTasks
 		}
 		private async Task WriteXmlAsync()
 		{
-			await currentList.__n3a21fcf66279c01ec0056d00();
+			await currentList.GetServerRelativePath();
 			string path = SharePointListExporter.unHF7Z + StringTable.ReadText286();
 			try
 			{

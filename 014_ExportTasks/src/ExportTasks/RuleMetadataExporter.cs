@@ -103,7 +103,7 @@ namespace ExportTasks
                     RuleRow = RuleTable.NewRow();
                 }
                 RuleRow[StringTable.ReadTextAt25420Length18()] = context.BYp5WZ();
-                RuleRow[StringTable.ReadText337()] = context.__n3a21fcf66279c01ec0056d00();
+                RuleRow[StringTable.ReadText337()] = context.GetServerRelativePath();
             }
         }
     }

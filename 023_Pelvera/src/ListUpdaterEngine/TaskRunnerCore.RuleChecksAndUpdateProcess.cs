@@ -838,7 +838,7 @@ namespace ListUpdaterEngine
                             // is taken by cutting off the root prefix from gk. Otherwise it is
                             // built from the list's own base plus the rest of gk after the cached
                             // folder path.
-                            if (string.Equals(gr.__n3a21fcf66279c01ec0056d00(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(gr.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
                                 tmpFileDirectory = gk.Substring(gr.GetWeb().__n35486bd99d56c30be7b46863().Length);
                             }

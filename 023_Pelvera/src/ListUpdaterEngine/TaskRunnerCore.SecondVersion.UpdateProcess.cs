@@ -616,7 +616,7 @@ namespace ListUpdaterEngine
                                 // path with the root prefix removed. Otherwise the site's relative
                                 // URL is put in front of the rest of the path beyond the site URL.
                                 // This assumes the path starts with that prefix.
-                                if (string.Equals(gp.__n3a21fcf66279c01ec0056d00(), "/", StringComparison.InvariantCultureIgnoreCase))
+                                if (string.Equals(gp.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     folderUrl = gi.Substring(gp.GetWeb().__n35486bd99d56c30be7b46863().Length);
                                 }

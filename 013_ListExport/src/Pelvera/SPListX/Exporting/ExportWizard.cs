@@ -212,7 +212,7 @@ namespace Pelvera.SPListX.Exporting
                 siteRelativeUrl = sites.RelativeUrl;
                 relativePath = sites.__nd8854e557838932bfe799d76().RelativeUrl;
                 listTitle = sites.GetList().BYp5WZ();
-                parentRelativeUrl = sites.GetList().__n3a21fcf66279c01ec0056d00();
+                parentRelativeUrl = sites.GetList().GetServerRelativePath();
                 siteDepth = GetPathDepth(siteRelativePath);
 
                 if (sites.nQbPw().Contains(b.ar.μ()))
