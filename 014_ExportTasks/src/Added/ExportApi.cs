@@ -253,7 +253,7 @@ namespace ExportApi
         // The names the metadata writers, resolvers and rules of the other versions read a column by (the same
         // names as on the 013 remote model's columns): type name, type kind, hidden, from the base type,
         // choices, currency locale.
-        public string __n78998f793778bde12540f073() => Field.FieldType;
+        public string GetFieldTypeName() => Field.FieldType;
 
         public FieldType vSjSN() => (FieldType)Field.FieldTypeKind;
 

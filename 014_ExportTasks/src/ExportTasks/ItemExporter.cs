@@ -742,9 +742,9 @@ namespace ExportTasks
 			{
 				if (SharePointListExporter.TaskSettings.Metadata.MetadataCustomFormats.Count > 0)
 				{
-					if (field.__n78998f793778bde12540f073() == StringTable.α())
+					if (field.GetFieldTypeName() == StringTable.α())
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats titleFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (titleFormat != null && !string.IsNullOrEmpty(titleFormat.customFormat))
 						{
 							// An unmatched title gives a default entry, which is passed on as it
@@ -761,7 +761,7 @@ namespace ExportTasks
 						|| string.Equals(field.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
 						|| field.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (dateFormat != null && !string.IsNullOrEmpty(dateFormat.customFormat))
 						{
 							DateTime dateValue = DateTime.MinValue;
@@ -778,11 +778,11 @@ namespace ExportTasks
 							result = valueText;
 						}
 					}
-					else if (field.__n78998f793778bde12540f073() == StringTable.DecodeAt88Len18())
+					else if (field.GetFieldTypeName() == StringTable.DecodeAt88Len18())
 					{
 						try
 						{
-							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+							Pelvera.SPListX.Exporting.Model.MetadataFormats lookupFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 							if (lookupFormat != null && !string.IsNullOrEmpty(lookupFormat.customFormat))
 							{
 								string[] values = MetadataResolver.SplitValues(valueText);
@@ -808,7 +808,7 @@ namespace ExportTasks
 								session.__n75d6f53eed260574c386292f(), ex.Message);
 						}
 					}
-					else if (field.__n78998f793778bde12540f073() == StringTable.DecodeAt19694Len24())
+					else if (field.GetFieldTypeName() == StringTable.DecodeAt19694Len24())
 					{
 						// The term value comes from the item itself, not from the cell value
 						// passed in.
@@ -818,7 +818,7 @@ namespace ExportTasks
 					}
 					else if (field.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
 					{
-						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (choiceFormat != null && !string.IsNullOrEmpty(choiceFormat.customFormat))
 						{
 							string[] choices = valueText.Split(',');
@@ -850,7 +850,7 @@ namespace ExportTasks
 					else
 					{
 						MetadataResolver resolver = MetadataResolver.Create(field, result, timeZoneId, null, string.Empty, null, null, exportTask.LogId);
-						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.__n78998f793778bde12540f073());
+						Pelvera.SPListX.Exporting.Model.MetadataFormats customFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (customFormat != null && !string.IsNullOrEmpty(customFormat.customFormat))
 						{
 							result = resolver.ResolveWithFormat(customFormat);

@@ -56,7 +56,7 @@ namespace ExportTasks
 						default:
 							foreach (ExportApi.ExportContext2 item5 in list)
 							{
-								yd.csc.Rows.Add(text3, item5.GetDisplayName(), item5.__n78998f793778bde12540f073(), true);
+								yd.csc.Rows.Add(text3, item5.GetDisplayName(), item5.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.SelectedColumns:
@@ -72,7 +72,7 @@ namespace ExportTasks
 								}
 								else
 								{
-									yd.csc.Rows.Add(text3, item6.GetDisplayName(), item6.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item6.GetDisplayName(), item6.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -83,19 +83,19 @@ namespace ExportTasks
 							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
-								yd.csc.Rows.Add(text3, item7.GetDisplayName(), item7.__n78998f793778bde12540f073(), true);
+								yd.csc.Rows.Add(text3, item7.GetDisplayName(), item7.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.CustomColumns:
 							foreach (ExportApi.ExportContext2 item8 in list)
 							{
-								if (!item8.__n0d854899206c6f0fc274e1f1() && (!(item8.__n78998f793778bde12540f073() != StringTable.ReadText290()) || !item8.__n9b0c9453e3f0e04cee73e708()))
+								if (!item8.__n0d854899206c6f0fc274e1f1() && (!(item8.GetFieldTypeName() != StringTable.ReadText290()) || !item8.__n9b0c9453e3f0e04cee73e708()))
 								{
-									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 								else if (string.Equals(item8.GetInternalName(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.__n78998f793778bde12540f073(), true);
+									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -103,7 +103,7 @@ namespace ExportTasks
 					}
 					foreach (ExportApi.ExportContext2 item9 in list)
 					{
-						yd.shqTH.Rows.Add(text3, item9.GetDisplayName(), item9.__n78998f793778bde12540f073());
+						yd.shqTH.Rows.Add(text3, item9.GetDisplayName(), item9.GetFieldTypeName());
 					}
 					// Each configured filter field with no list field of the same display name
 					// (ignoring case) is recorded in cse.

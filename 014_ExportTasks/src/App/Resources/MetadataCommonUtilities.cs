@@ -26,7 +26,7 @@ namespace App.Resources
             Field = headerHandler;
             this.ajg = headerHandler.GetHooks();
             ColumnName = headerHandler.GetDisplayName();
-            FieldType = headerHandler.__n78998f793778bde12540f073();
+            FieldType = headerHandler.GetFieldTypeName();
             DefaultValue = defaultValue;
             TaskId = taskId;
         }
@@ -39,15 +39,15 @@ namespace App.Resources
                 // For example, the field-type check for OutcomeChoice must run before Choice and
                 // MultiChoice, and type-name checks earlier in the chain take priority over later
                 // ones.
-                if (string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText416() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime))
+                if (string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.GetFieldTypeName() == StringTable.ReadText416() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime))
                 {
                     return new DateTimeMetadata(headerHandler, defaultValue, siteId, targetTimeZoneInfo, prefixCharacterForNumericValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.α())
+                if (headerHandler.GetFieldTypeName() == StringTable.α())
                 {
                     return new PageTitleMetadata(headerHandler, termStore, cachedTaxonomyItems, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt88Len18())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt88Len18())
                 {
                     return new LookupResolver(headerHandler, termStore, cachedTaxonomyItems, defaultValue, taskId);
                 }
@@ -67,15 +67,15 @@ namespace App.Resources
                 {
                     return new IndexedResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt718Len34())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt718Len34())
                 {
                     return new SplitValueMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt25692Len44())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt25692Len44())
                 {
                     return new MultiValueMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText420())
+                if (headerHandler.GetFieldTypeName() == StringTable.ReadText420())
                 {
                     return new CurrencyMetadata(headerHandler, defaultValue, taskId);
                 }
@@ -83,27 +83,27 @@ namespace App.Resources
                 {
                     return new DateFormatMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.Г() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Note)
+                if (headerHandler.GetFieldTypeName() == StringTable.Г() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Note)
                 {
                     return new FormattingResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.А())
+                if (headerHandler.GetFieldTypeName() == StringTable.А())
                 {
                     return new PairMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt4136Len22())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt4136Len22())
                 {
                     return new PairListMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.DecodeAt19694Len24())
+                if (headerHandler.GetFieldTypeName() == StringTable.DecodeAt19694Len24())
                 {
                     return new TermPathMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText419())
+                if (headerHandler.GetFieldTypeName() == StringTable.ReadText419())
                 {
                     return new PercentResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.__n78998f793778bde12540f073() == StringTable.ReadText290())
+                if (headerHandler.GetFieldTypeName() == StringTable.ReadText290())
                 {
                     return new ListValueMetadata(headerHandler, defaultValue, taskId);
                 }
