@@ -37,7 +37,7 @@ namespace __n9571a7e38acef1757c493517
         public System.Xml.XmlNode GetColumnNode() { return Field.FieldNode; }
 
         /// <summary>True for a column the list hides from its forms.</summary>
-        public bool __n0d854899206c6f0fc274e1f1() { return Field.Hidden; }
+        public bool IsColumnHidden() { return Field.Hidden; }
         /// <summary>True for a column of the list's base type (not added by a user).</summary>
         public bool __n9b0c9453e3f0e04cee73e708() { return Field.FromBaseType; }
     }

@@ -120,10 +120,10 @@ namespace ListExport
                                     try
                                     {
                                         // A column is included only when
-                                        // __n0d854899206c6f0fc274e1f1() is false and either its
+                                        // IsColumnHidden() is false and either its
                                         // GetFieldTypeName() value equals the constant
                                         // or __n9b0c9453e3f0e04cee73e708() is false.
-                                        if (!column.__n0d854899206c6f0fc274e1f1() && (column.GetFieldTypeName() == StringTable.С() || !column.__n9b0c9453e3f0e04cee73e708()))
+                                        if (!column.IsColumnHidden() && (column.GetFieldTypeName() == StringTable.С() || !column.__n9b0c9453e3f0e04cee73e708()))
                                         {
                                             uu.Add(column);
                                             ut[column.GetInternalName()] = column;

@@ -259,7 +259,7 @@ namespace ExportApi
 
         public bool __nfe2e98b9a7ccf398a5cfc5b0() => Field.Hidden;
 
-        public bool __n0d854899206c6f0fc274e1f1() => Field.Hidden;
+        public bool IsColumnHidden() => Field.Hidden;
 
         public bool __n9b0c9453e3f0e04cee73e708() => Field.FromBaseType;
 
