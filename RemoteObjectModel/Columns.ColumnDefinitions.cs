@@ -39,7 +39,7 @@ namespace __n9571a7e38acef1757c493517
         /// <summary>True for a column the list hides from its forms.</summary>
         public bool IsColumnHidden() { return Field.Hidden; }
         /// <summary>True for a column of the list's base type (not added by a user).</summary>
-        public bool __n9b0c9453e3f0e04cee73e708() { return Field.FromBaseType; }
+        public bool IsFromBaseType() { return Field.FromBaseType; }
     }
 
     /// <summary>The column definitions of a list.</summary>

@@ -122,8 +122,8 @@ namespace ListExport
                                         // A column is included only when
                                         // IsColumnHidden() is false and either its
                                         // GetFieldTypeName() value equals the constant
-                                        // or __n9b0c9453e3f0e04cee73e708() is false.
-                                        if (!column.IsColumnHidden() && (column.GetFieldTypeName() == StringTable.С() || !column.__n9b0c9453e3f0e04cee73e708()))
+                                        // or IsFromBaseType() is false.
+                                        if (!column.IsColumnHidden() && (column.GetFieldTypeName() == StringTable.С() || !column.IsFromBaseType()))
                                         {
                                             uu.Add(column);
                                             ut[column.GetInternalName()] = column;

@@ -261,7 +261,7 @@ namespace ExportApi
 
         public bool IsColumnHidden() => Field.Hidden;
 
-        public bool __n9b0c9453e3f0e04cee73e708() => Field.FromBaseType;
+        public bool IsFromBaseType() => Field.FromBaseType;
 
         public List<string> __nc7f9c0771b0438e0da885fae() => Field.Choices;
 

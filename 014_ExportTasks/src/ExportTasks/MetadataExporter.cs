@@ -89,7 +89,7 @@ namespace ExportTasks
 						case ExportMetadataColumnsOptions.CustomColumns:
 							foreach (ExportApi.ExportContext2 item8 in list)
 							{
-								if (!item8.IsColumnHidden() && (!(item8.GetFieldTypeName() != StringTable.ReadText290()) || !item8.__n9b0c9453e3f0e04cee73e708()))
+								if (!item8.IsColumnHidden() && (!(item8.GetFieldTypeName() != StringTable.ReadText290()) || !item8.IsFromBaseType()))
 								{
 									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
