@@ -257,7 +257,7 @@ namespace ExportApi
 
         public FieldType vSjSN() => (FieldType)Field.FieldTypeKind;
 
-        public bool __nfe2e98b9a7ccf398a5cfc5b0() => Field.Hidden;
+        public bool IsFieldHidden() => Field.Hidden;
 
         public bool IsColumnHidden() => Field.Hidden;
 

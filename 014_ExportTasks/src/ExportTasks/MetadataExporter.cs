@@ -63,7 +63,7 @@ namespace ExportTasks
 							// A field is kept if it is a selected name and passes the visibility
 							// check, or if its internal name equals ReadText299.
 							foreach (ExportApi.ExportContext2 item6 in from x in list
-							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.GetDisplayName()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
+							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.GetDisplayName()) && !x.IsFieldHidden() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
 								if (item6 is null)
@@ -80,7 +80,7 @@ namespace ExportTasks
 							// The visibility filter is applied, but the field matching ReadText299
 							// is always kept.
 							foreach (ExportApi.ExportContext2 item7 in from x in list
-							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.GetInternalName() == StringTable.ReadText299()
+							where !x.IsFieldHidden() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
 								yd.csc.Rows.Add(text3, item7.GetDisplayName(), item7.GetFieldTypeName(), true);
