@@ -193,7 +193,7 @@ namespace __n9571a7e38acef1757c493517
         }
 
         /// <summary>The choice values of a choice field.</summary>
-        public StringCollection __nc7f9c0771b0438e0da885fae()
+        public StringCollection GetChoices()
         {
             return _field.Choices ?? new StringCollection();
         }

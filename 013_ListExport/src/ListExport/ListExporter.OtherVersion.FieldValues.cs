@@ -98,7 +98,7 @@ namespace ListExport
                 }
                 else if (fieldType == ExportStrings.aca())
                 {
-                    var lookUpValues = mapping.__nc7f9c0771b0438e0da885fae();
+                    var lookUpValues = mapping.GetChoices();
                     formatValue = fieldValue.Replace(ExportStrings.bhk(), ExportStrings.ayo()).TrimEnd(new char[] { ';' });
                     int position = 1;
                     foreach (var lookUpValue in lookUpValues)
@@ -113,7 +113,7 @@ namespace ListExport
                 }
                 else if (fieldType == ExportStrings.ayk())
                 {
-                    var lookUpValues = mapping.__nc7f9c0771b0438e0da885fae();
+                    var lookUpValues = mapping.GetChoices();
                     string lookupText = fieldValue.Replace(ExportStrings.bhk(), ExportStrings.ayo()).TrimStart(new char[] { ';' });
                     string[] lookupEntries = lookupText.Split(new char[] { ';' });
                     lookupText = string.Empty;
@@ -189,7 +189,7 @@ namespace ListExport
                 }
                 else if (fieldType == ExportStrings.abw() || fieldType == ExportStrings.btt())
                 {
-                    var lookUpValues = mapping.__nc7f9c0771b0438e0da885fae();
+                    var lookUpValues = mapping.GetChoices();
                     formatValue = fieldValue.Replace(ExportStrings.bhk(), ExportStrings.ayo()).TrimEnd(new char[] { ';' });
                     int position = 1;
                     foreach (var lookUpValue in lookUpValues)

@@ -263,7 +263,7 @@ namespace ExportApi
 
         public bool IsFromBaseType() => Field.FromBaseType;
 
-        public List<string> __nc7f9c0771b0438e0da885fae() => Field.Choices;
+        public List<string> GetChoices() => Field.Choices;
 
         public int __n58320fcc81fdd357b1469791() => Field.CurrencyLocaleId;
 

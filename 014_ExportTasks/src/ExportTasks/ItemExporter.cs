@@ -830,7 +830,7 @@ namespace ExportTasks
 									string trimmedChoice = choice.Trim();
 									// IndexOf returns -1 for a choice not in the field's list, so
 									// the token index becomes 0; known choices count from 1.
-									int choiceIndex = field.__nc7f9c0771b0438e0da885fae().IndexOf(trimmedChoice) + 1;
+									int choiceIndex = field.GetChoices().IndexOf(trimmedChoice) + 1;
 									// Each new choice goes in front of the previous result, so the
 									// output lists choices in reverse order.
 									result = string.Concat(IndexMetadata.ReplaceTokens(trimmedChoice, choiceIndex.ToString(), choiceFormat.customFormat), StringTable.DecodeAt8610Len2(), result, StringTable.DecodeAt8610Len2());

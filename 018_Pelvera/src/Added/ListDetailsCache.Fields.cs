@@ -78,7 +78,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 if (!_destinationListChoiceUpdateFields.ContainsKey(field) && (type == "Choice" || type == "MultiChoice"))
                 {
                     StringCollection choices = new StringCollection();
-                    foreach (string choice in field.__nc7f9c0771b0438e0da885fae())
+                    foreach (string choice in field.GetChoices())
                     {
                         choices.Add(choice);
                     }

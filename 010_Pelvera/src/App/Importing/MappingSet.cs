@@ -1758,9 +1758,9 @@ namespace App.Importing
             if (String.Equals(listField.GetFieldTypeName(), ImportMessages.auq(), StringComparison.InvariantCultureIgnoreCase) || String.Equals(listField.GetFieldTypeName(), ImportMessages.aur(), StringComparison.InvariantCultureIgnoreCase))
             {
                 // Count is read once to size the array; CopyTo then fills indexes 0 to Count - 1.
-                string[] values = new string[listField.__nc7f9c0771b0438e0da885fae().Count];
+                string[] values = new string[listField.GetChoices().Count];
 
-                listField.__nc7f9c0771b0438e0da885fae().CopyTo(values, 0);
+                listField.GetChoices().CopyTo(values, 0);
 
                 StringCollection valueCollection = new StringCollection();
 

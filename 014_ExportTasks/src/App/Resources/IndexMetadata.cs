@@ -20,7 +20,7 @@ namespace App.Resources
                 string value = DefaultValue;
                 // If no choice matches, position ends at the choice count. For example, an
                 // unmatched value among 3 choices gives 3, the same as the last choice.
-                foreach (var choice in Field.__nc7f9c0771b0438e0da885fae())
+                foreach (var choice in Field.GetChoices())
                 {
                     position++;
                     if (value == choice)

@@ -26,9 +26,9 @@ namespace App.Resources
                 // throws, is logged, and the raw value is returned.
                 if (!int.TryParse(DefaultValue, out index)) return DefaultValue;
 
-                if (Field.__nc7f9c0771b0438e0da885fae().Count > 0 && Field.__nc7f9c0771b0438e0da885fae()[index] != null)
+                if (Field.GetChoices().Count > 0 && Field.GetChoices()[index] != null)
                 {
-                    return Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(Field.__nc7f9c0771b0438e0da885fae()[index]);
+                    return Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(Field.GetChoices()[index]);
                 }
             }
             catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt30648Len50(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }

@@ -332,7 +332,7 @@ namespace App.Resources
                         // choices, so adding 1 gives a one-based position, with 0 meaning not
                         // found. For example, the third choice becomes 3 and an unknown value
                         // becomes 0.
-                        int num = Field.__nc7f9c0771b0438e0da885fae().IndexOf(text) + 1;
+                        int num = Field.GetChoices().IndexOf(text) + 1;
                         // Dictionary.Add throws on a repeated key, so a value that appears twice
                         // in the cell is logged here and kept only once.
                         dictionary.Add(text, num);
@@ -592,7 +592,7 @@ namespace App.Resources
             {
                 int num = 0;
                 string text = DefaultValue;
-                IEnumerable<string> choices = Field.__nc7f9c0771b0438e0da885fae();
+                IEnumerable<string> choices = Field.GetChoices();
                 foreach (string text2 in choices)
                 {
                     // The counter goes up before the comparison, so the result is one-based. When

@@ -1085,7 +1085,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     parts = values.Split(';');
                     foreach (string part in parts)
                     {
-                        if (field.__nc7f9c0771b0438e0da885fae().Contains(part))
+                        if (field.GetChoices().Contains(part))
                         {
                             result = result + part + s8MOg.p.adv();
                         }

@@ -640,8 +640,8 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                         // The choices are copied into a new StringCollection through an array. The
                         // entry therefore holds the values as they were when it was built, and
                         // later changes to the field's own collection do not affect it.
-                        var items = new string[field.__nc7f9c0771b0438e0da885fae().Count];
-                        field.__nc7f9c0771b0438e0da885fae().CopyTo(items, 0);
+                        var items = new string[field.GetChoices().Count];
+                        field.GetChoices().CopyTo(items, 0);
                         var stringCollection = new System.Collections.Specialized.StringCollection();
                         stringCollection.AddRange(items);
                         qz.Add(field, stringCollection);
