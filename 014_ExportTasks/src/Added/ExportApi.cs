@@ -265,7 +265,7 @@ namespace ExportApi
 
         public List<string> GetChoices() => Field.Choices;
 
-        public int __n58320fcc81fdd357b1469791() => Field.CurrencyLocaleId;
+        public int GetCurrencyLocaleId() => Field.CurrencyLocaleId;
 
         public bool IsHidden() => Field.Hidden;
 

@@ -25,11 +25,11 @@ namespace App.Resources
             {
                 var currencySymbol = string.Empty;
                 string value = DefaultValue;
-                if (Field.__n58320fcc81fdd357b1469791() != 0)
+                if (Field.GetCurrencyLocaleId() != 0)
                 {
                     // A locale id of 0 is skipped, so no symbol is added. An id that is not valid
                     // throws, which is logged, and the result is an empty string.
-                    currencySymbol = new CultureInfo(Field.__n58320fcc81fdd357b1469791()).NumberFormat.CurrencySymbol;
+                    currencySymbol = new CultureInfo(Field.GetCurrencyLocaleId()).NumberFormat.CurrencySymbol;
                 }
 
                 if (!string.IsNullOrEmpty(currencySymbol))
