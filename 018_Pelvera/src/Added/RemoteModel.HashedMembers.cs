@@ -21,7 +21,7 @@ namespace Pelvera.XPlica.Exporting
 
         // The list.
         /// <summary>The list's content type of that name (null when the list has none).</summary>
-        public static SPContentType __n1d8bd7d07fbeb69987a04b90(this IXPlicaList list, string name) => list.List.ContentTypes[name];
+        public static SPContentType FindContentType(this IXPlicaList list, string name) => list.List.ContentTypes[name];
 
         /// <summary>
         /// Associates the (source) content type with the list, under its name; returns the server's error text, empty

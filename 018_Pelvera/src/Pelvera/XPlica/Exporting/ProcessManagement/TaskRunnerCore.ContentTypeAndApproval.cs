@@ -284,7 +284,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				_destinationContentType = null;
 				if (contentTypeName != null)
 				{
-					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+					_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
 						// A file may not take a destination content type whose ID starts with this
@@ -317,13 +317,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
-								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
+								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
 								// When the value is above 1, the destination list associates the
 								// source type itself. Otherwise the x64 updater associates it by
 								// name.
 								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -365,7 +365,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									_destinationList.__n0bbd361442aae25a93022d76();
 									// The type is looked up again after the association, so the
 									// newly added type is the one applied.
-									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
@@ -409,7 +409,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				_destinationContentType = null;
 				if (contentTypeName != null)
 				{
-					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+					_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
 						_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
@@ -426,10 +426,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
-								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
+								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
 								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -466,7 +466,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								else
 								{
 									_destinationList.__n0bbd361442aae25a93022d76();
-									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
@@ -510,7 +510,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				_destinationContentType = null;
 				if (contentTypeName != null)
 				{
-					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+					_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
 						if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
@@ -534,10 +534,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
-								sourceContentTypes.Add(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName));
+								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
 								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.__n1d8bd7d07fbeb69987a04b90(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -574,7 +574,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								else
 								{
 									_destinationList.__n0bbd361442aae25a93022d76();
-									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
+									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
 										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
