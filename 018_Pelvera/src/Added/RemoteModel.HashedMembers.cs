@@ -27,7 +27,7 @@ namespace Pelvera.XPlica.Exporting
         /// Associates the (source) content type with the list, under its name; returns the server's error text, empty
         /// when it was associated.
         /// </summary>
-        public static string __n21273521aa95c44c159546a3(this IXPlicaList list, SPContentType contentType, ref string associatedName)
+        public static string AssociateListContentType(this IXPlicaList list, SPContentType contentType, ref string associatedName)
         {
             if (contentType == null)
                 return string.Empty;

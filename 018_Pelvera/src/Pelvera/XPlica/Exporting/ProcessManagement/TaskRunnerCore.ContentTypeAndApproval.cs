@@ -323,7 +323,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								// name.
 								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -429,7 +429,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
 								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
@@ -537,7 +537,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
 								if ((int)_destinationList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 								{
-									string associationError = _destinationList.__n21273521aa95c44c159546a3(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
+									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
 									{
 										associationErrors = new string[1]
