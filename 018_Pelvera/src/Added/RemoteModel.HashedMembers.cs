@@ -36,7 +36,7 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>Drops the list's content types read so far, so the next lookup reads the newly associated ones.</summary>
-        public static void __n0bbd361442aae25a93022d76(this IXPlicaList list) => list.List.ResetContentTypes();
+        public static void ClearCachedContentTypes(this IXPlicaList list) => list.List.ResetContentTypes();
 
         /// <summary>The list's name, as the server-service client's content type association names the list.</summary>
         public static string BYp5WZ(this IXPlicaList list) => list.List.Title;

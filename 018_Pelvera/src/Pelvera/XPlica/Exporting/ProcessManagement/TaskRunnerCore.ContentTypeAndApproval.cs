@@ -362,7 +362,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								else
 								{
-									_destinationList.__n0bbd361442aae25a93022d76();
+									_destinationList.ClearCachedContentTypes();
 									// The type is looked up again after the association, so the
 									// newly added type is the one applied.
 									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
@@ -465,7 +465,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								else
 								{
-									_destinationList.__n0bbd361442aae25a93022d76();
+									_destinationList.ClearCachedContentTypes();
 									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (!_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
@@ -573,7 +573,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								else
 								{
-									_destinationList.__n0bbd361442aae25a93022d76();
+									_destinationList.ClearCachedContentTypes();
 									_destinationContentType = _destinationList.FindContentType(contentTypeName.Trim());
 									if (_destinationContentType.Id.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
