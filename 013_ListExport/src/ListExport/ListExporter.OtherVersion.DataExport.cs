@@ -352,7 +352,7 @@ namespace ListExport
                 {
                     // Number output uses the culture of the field's parent list, not the thread
                     // culture.
-                    CultureInfo culture = new CultureInfo(field.__ne076367b87d8001260849ec1().__n1d5807abc8184973b577bed1(), false);
+                    CultureInfo culture = new CultureInfo(field.GetOwnerList().__n1d5807abc8184973b577bed1(), false);
 
                     // Percentage fields store fractions. Example: 0.25 becomes 25 before
                     // formatting. Integer text is tried first, so 1 gives 100.

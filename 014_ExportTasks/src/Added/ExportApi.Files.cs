@@ -254,7 +254,7 @@ namespace ExportApi
         internal ExportOptions OwnerList;
 
         /// <summary>The column's list, as the metadata resolvers read it.</summary>
-        public ExportOptions __ne076367b87d8001260849ec1() => OwnerList;
+        public ExportOptions GetOwnerList() => OwnerList;
 
         public ExportHooks GetHooks() => OwnerList?.GetHooks();
 

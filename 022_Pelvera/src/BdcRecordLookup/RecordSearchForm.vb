@@ -101,7 +101,7 @@ Public Class RecordSearchForm
 
         displayName = fieldKey
 
-        For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In _bdcField.__ne076367b87d8001260849ec1().GetListFields()
+        For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In _bdcField.GetOwnerList().GetListFields()
             If fieldKey.Equals(mapping.GetInternalName()) Then
                 displayName = mapping.GetDisplayName()
                 Exit For

@@ -21,7 +21,7 @@ namespace ListUpdaterEngine {
                 }
                 int wssId = -1;
                 try {
-                    lcid = field.__ne076367b87d8001260849ec1().__nc42249396cb3145d78cca72c();
+                    lcid = field.GetOwnerList().__nc42249396cb3145d78cca72c();
                     string trimmed = value.Trim();
                     // Only a ';' after the first character counts as a second value here. A
                     // single-value field then rejects the input with an error and writes nothing.
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine {
                 }
                 int wssId = -1;
                 try {
-                    lcid = field.__ne076367b87d8001260849ec1().__nc42249396cb3145d78cca72c();
+                    lcid = field.GetOwnerList().__nc42249396cb3145d78cca72c();
                     string trimmed = value.Trim();
                     // For this one field name, the value is written to a different column with a
                     // fixed prefix. No term lookup happens.
@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                             parentPath = text.Substring(0, separatorIndex).Trim();
                         }
                     }
-                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), label, lcid);
+                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.GetOwnerList().__n75d6f53eed260574c386292f(), field.GetInternalName(), label, lcid);
                     if (terms != null && terms.Length > 0) {
                         if (hasPath) {
                             foreach (Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term in terms) {
@@ -363,7 +363,7 @@ namespace ListUpdaterEngine {
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = fs.rjzlR(field.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), field.GetInternalName(), new System.Guid(parentId), missingPath);
+                        created = fs.rjzlR(field.GetOwnerList().__n75d6f53eed260574c386292f(), field.GetInternalName(), new System.Guid(parentId), missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;

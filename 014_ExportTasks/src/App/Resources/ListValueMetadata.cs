@@ -20,7 +20,7 @@ namespace App.Resources
                 value = Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(value);
                 // .Result blocks until the locale lookup finishes. The lookup is awaited again for
                 // every value.
-                var localeId = (int)Field.__ne076367b87d8001260849ec1().__n1485d117d4eabeb90db4d9f5().Result;
+                var localeId = (int)Field.GetOwnerList().__n1485d117d4eabeb90db4d9f5().Result;
                 if (localeId == 171)
                 {
                     if (value == StringTable.Ε())
@@ -54,7 +54,7 @@ namespace App.Resources
             {
                 string value = DefaultValue;
                 value = Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(value);
-                var localeId = (int)Field.__ne076367b87d8001260849ec1().__n1485d117d4eabeb90db4d9f5().Result;
+                var localeId = (int)Field.GetOwnerList().__n1485d117d4eabeb90db4d9f5().Result;
                 if (localeId == 171)
                 {
                     if (value == StringTable.Ε())
