@@ -8,7 +8,7 @@ namespace Converters
         internal static string __nfeb47176d90926c05dadeb5c(string value) => FormatHelper.StringMatcher.Escape(value);
 
         /// <summary>A column value without the lists web service's "id;#" tag (ValueConverter.Normalize).</summary>
-        internal static string __n980cb59d964d9ae4a815a331(string value) => ValueConverter.Normalize(value);
+        internal static string StripIdPrefix(string value) => ValueConverter.Normalize(value);
 
         internal static string BuildKey(string url) => UrlHelper.BuildKey(url);
 
