@@ -5,7 +5,7 @@ namespace Converters
     internal static class __n80dd726806ceb6238feabd1c
     {
         /// <summary>A CSV cell: the same quoting as the action logs (FormatHelper.StringMatcher).</summary>
-        internal static string __nfeb47176d90926c05dadeb5c(string value) => FormatHelper.StringMatcher.Escape(value);
+        internal static string EscapeCsvCell(string value) => FormatHelper.StringMatcher.Escape(value);
 
         /// <summary>A column value without the lists web service's "id;#" tag (ValueConverter.Normalize).</summary>
         internal static string StripIdPrefix(string value) => ValueConverter.Normalize(value);
