@@ -14,7 +14,7 @@ namespace Converters
 
         internal static string BuildKey(System.Uri webUri, string url) => UrlHelper.BuildKey(webUri, url);
 
-        internal static string __n19ceaad96a94e71dafd50010(string text) => UrlHelper.Encode(text);
+        internal static string EscapeQueryLiteral(string text) => UrlHelper.Encode(text);
     }
 
     /// <summary>A yes/no column's value as the metadata file shows it.</summary>
