@@ -2,7 +2,7 @@
 // callers in 014; members are added as the files that call them come into the build.
 namespace Converters
 {
-    internal static class __n80dd726806ceb6238feabd1c
+    internal static class TextConverter
     {
         /// <summary>A CSV cell: the same quoting as the action logs (FormatHelper.StringMatcher).</summary>
         internal static string EscapeCsvCell(string value) => FormatHelper.StringMatcher.Escape(value);

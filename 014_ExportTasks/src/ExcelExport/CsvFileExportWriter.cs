@@ -118,7 +118,7 @@ namespace ExcelExport
                     str2 = XmlConvert.DecodeName(text);
                     if (str2 != "")
                     {
-                        this.writer.Write(__n80dd726806ceb6238feabd1c.EscapeCsvCell(str2.Trim()) + StringTable.Θ());
+                        this.writer.Write(TextConverter.EscapeCsvCell(str2.Trim()) + StringTable.Θ());
                     }
                 }
                 writer.WriteLine();
@@ -165,7 +165,7 @@ namespace ExcelExport
                                     {
                                         value = "";
                                     }
-                                    this.writer.Write(__n80dd726806ceb6238feabd1c.EscapeCsvCell(value.Trim()) + StringTable.Θ());
+                                    this.writer.Write(TextConverter.EscapeCsvCell(value.Trim()) + StringTable.Θ());
                                 }
                                 catch (Exception exception)
                                 {

@@ -83,7 +83,7 @@ namespace ExportTasks
 
                 // Builds the address the HTTP route requests from the library path and the
                 // server-relative path.
-                _FilePath = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(libraryPath), serverRelativePath);
+                _FilePath = Converters.TextConverter.BuildKey(new Uri(libraryPath), serverRelativePath);
                 _FileSize = await qx.__naca6d4e37debfe7d592652fd();
 
                 _HyperActionRow.ByteCount = _FileSize;

@@ -68,7 +68,7 @@ namespace ExportTasks
                         DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText277(), new string[1] { StringTable.ReadText278() });
                         return;
                     }
-                    itemUrl = Converters.__n80dd726806ceb6238feabd1c.BuildKey(new Uri(webUrl), itemPath);
+                    itemUrl = Converters.TextConverter.BuildKey(new Uri(webUrl), itemPath);
                     // If itemUrl has no '/', LastIndexOf returns -1 and Substring throws. The
                     // outer catch handles that and the version is not recorded.
                     fileStatistics.Path = itemUrl?.Substring(0, itemUrl.LastIndexOf('/')) ?? string.Empty;
@@ -679,7 +679,7 @@ namespace ExportTasks
                 // The row lookup uses the item id and the escaped source URL. Zero matches inserts
                 // a new row; otherwise the row is updated. Both commands bind the same six
                 // parameters.
-                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.__n80dd726806ceb6238feabd1c.EscapeQueryLiteral(StringTable.ReadText249() + zp.x4GjlZ() + StringTable.ReadText249()));
+                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + zp.x4GjlZ() + StringTable.ReadText249()));
                 int count = 0;
                 int matches = await task.Session.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), delegate
                 {

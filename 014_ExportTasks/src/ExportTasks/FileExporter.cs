@@ -54,7 +54,7 @@ namespace ExportTasks
                 this.ResultInfo.ResultNumber = 1;
                 this.Destination = this.SourceKey;
                 string folderId = await this.tf.GetServerRelativePath();
-                this.FileKey = Converters.__n80dd726806ceb6238feabd1c.BuildKey(folderId);
+                this.FileKey = Converters.TextConverter.BuildKey(folderId);
                 // An empty key is recorded as a failure and counted in failedCount, but initialisation
                 // continues and the remaining fields are still filled.
                 if(string.IsNullOrEmpty(this.FileKey))
@@ -66,7 +66,7 @@ namespace ExportTasks
                 
                 System.Uri siteUri = new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863());
                 string folderUrl = await this.tf.GetServerRelativePath();
-                this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.BuildKey(siteUri, folderUrl);
+                this.SourceAddress = Converters.TextConverter.BuildKey(siteUri, folderUrl);
                 this.Author = ExportApi.ExportFile.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
                 System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.ItemCount);
                 System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ItemTotal);

@@ -28,7 +28,7 @@ namespace App.Resources
 
                 if (Field.GetChoices().Count > 0 && Field.GetChoices()[index] != null)
                 {
-                    return Converters.__n80dd726806ceb6238feabd1c.StripIdPrefix(Field.GetChoices()[index]);
+                    return Converters.TextConverter.StripIdPrefix(Field.GetChoices()[index]);
                 }
             }
             catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(TaskId, Field.GetInternalName(), StringTable.DecodeAt30648Len50(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }

@@ -17,7 +17,7 @@ namespace App.Resources
             try
             {
                 string value = DefaultValue;
-                value = Converters.__n80dd726806ceb6238feabd1c.StripIdPrefix(value);
+                value = Converters.TextConverter.StripIdPrefix(value);
                 // .Result blocks until the locale lookup finishes. The lookup is awaited again for
                 // every value.
                 var localeId = (int)Field.GetOwnerList().__n1485d117d4eabeb90db4d9f5().Result;
@@ -53,7 +53,7 @@ namespace App.Resources
             try
             {
                 string value = DefaultValue;
-                value = Converters.__n80dd726806ceb6238feabd1c.StripIdPrefix(value);
+                value = Converters.TextConverter.StripIdPrefix(value);
                 var localeId = (int)Field.GetOwnerList().__n1485d117d4eabeb90db4d9f5().Result;
                 if (localeId == 171)
                 {

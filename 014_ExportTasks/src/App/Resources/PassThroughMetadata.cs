@@ -17,7 +17,7 @@ namespace App.Resources
 
         protected override string GetDefaultMetadataValue()
         {
-            return Converters.__n80dd726806ceb6238feabd1c.StripIdPrefix(DefaultValue);
+            return Converters.TextConverter.StripIdPrefix(DefaultValue);
         }
     }
 }
