@@ -20,7 +20,7 @@ namespace Converters
     /// <summary>A yes/no column's value as the metadata file shows it.</summary>
     internal static class __neb6fdc09494c331b65b0012f
     {
-        internal static string __n1d9ef99b305da053e3201733(bool value) => value ? "Yes" : "No";
+        internal static string ToYesNo(bool value) => value ? "Yes" : "No";
     }
 
     /// <summary>A date as the version columns are matched by it: to the whole second.</summary>

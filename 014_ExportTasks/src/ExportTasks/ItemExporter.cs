@@ -233,12 +233,12 @@ namespace ExportTasks
 											// entry in the format list decides the output.
 											foreach (var customFormat in SharePointListExporter.TaskSettings.Metadata.MetadataCustomFormats)
 											{
-												formattedValue = customFormat.customFormat == StringTable.DecodeAt30326Len20() ? parsedValue.ToString() : Converters.__neb6fdc09494c331b65b0012f.__n1d9ef99b305da053e3201733(parsedValue);
+												formattedValue = customFormat.customFormat == StringTable.DecodeAt30326Len20() ? parsedValue.ToString() : Converters.__neb6fdc09494c331b65b0012f.ToYesNo(parsedValue);
 											}
 										}
 										else
 										{
-											formattedValue = Converters.__neb6fdc09494c331b65b0012f.__n1d9ef99b305da053e3201733(parsedValue);
+											formattedValue = Converters.__neb6fdc09494c331b65b0012f.ToYesNo(parsedValue);
 										}
 									}
 									else
