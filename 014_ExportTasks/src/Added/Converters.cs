@@ -18,7 +18,7 @@ namespace Converters
     }
 
     /// <summary>A yes/no column's value as the metadata file shows it.</summary>
-    internal static class __neb6fdc09494c331b65b0012f
+    internal static class BooleanConverter
     {
         internal static string ToYesNo(bool value) => value ? "Yes" : "No";
     }

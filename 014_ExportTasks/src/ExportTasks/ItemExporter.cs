@@ -233,12 +233,12 @@ namespace ExportTasks
 											// entry in the format list decides the output.
 											foreach (var customFormat in SharePointListExporter.TaskSettings.Metadata.MetadataCustomFormats)
 											{
-												formattedValue = customFormat.customFormat == StringTable.DecodeAt30326Len20() ? parsedValue.ToString() : Converters.__neb6fdc09494c331b65b0012f.ToYesNo(parsedValue);
+												formattedValue = customFormat.customFormat == StringTable.DecodeAt30326Len20() ? parsedValue.ToString() : Converters.BooleanConverter.ToYesNo(parsedValue);
 											}
 										}
 										else
 										{
-											formattedValue = Converters.__neb6fdc09494c331b65b0012f.ToYesNo(parsedValue);
+											formattedValue = Converters.BooleanConverter.ToYesNo(parsedValue);
 										}
 									}
 									else
