@@ -24,7 +24,7 @@ namespace Converters
     }
 
     /// <summary>A date as the version columns are matched by it: to the whole second.</summary>
-    internal static class __nac7c2d90d8c24fd08414354e
+    internal static class VersionDateConverter
     {
         internal static System.DateTime TruncateToSeconds(System.DateTime value) => new System.DateTime(value.Year, value.Month, value.Day, value.Hour, value.Minute, value.Second, value.Kind);
     }

@@ -630,7 +630,7 @@ namespace ExportTasks
 							{
 								// Both dates are normalized by the same converter before
 								// comparing, so only the part it keeps decides a match.
-								if (DateTime.Equals(Converters.__nac7c2d90d8c24fd08414354e.TruncateToSeconds(fieldDate), Converters.__nac7c2d90d8c24fd08414354e.TruncateToSeconds(recordDate)))
+								if (DateTime.Equals(Converters.VersionDateConverter.TruncateToSeconds(fieldDate), Converters.VersionDateConverter.TruncateToSeconds(recordDate)))
 								{
 									if (fieldVersion.Attributes[fieldAttribute] != null)
 									{
