@@ -109,7 +109,7 @@ namespace ExportApi
             return author == null ? null : new ItemDetails(author);
         }
 
-        public async Task<ItemDetails> __n854c2fbd479c8e17f780c9db()
+        public async Task<ItemDetails> GetEditorDetailsAsync()
         {
             SPPrincipalCache editor = await Target.Editor;
             return editor == null ? null : new ItemDetails(editor);
@@ -145,7 +145,7 @@ namespace ExportApi
 
         public Task<ItemDetails> GetFileDetailsAsync() => nQbPw();
 
-        public Task<ItemDetails> GetExtensionDetailsAsync() => __n854c2fbd479c8e17f780c9db();
+        public Task<ItemDetails> GetExtensionDetailsAsync() => GetEditorDetailsAsync();
 
         public string GetServerRelativeUrl() => Target.ItemUrl;
 
@@ -465,7 +465,7 @@ namespace ExportApi
 
         public Task<ItemDetails> GetAuthorAsync() => nQbPw();
 
-        public Task<ItemDetails> GetEditorAsync() => __n854c2fbd479c8e17f780c9db();
+        public Task<ItemDetails> GetEditorAsync() => GetEditorDetailsAsync();
 
         /// <summary>The id of the item's author (its owner, as the rules match it among the site's users).</summary>
         public string GetOwnerId() => Target.AuthorId;

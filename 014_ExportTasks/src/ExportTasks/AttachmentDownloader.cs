@@ -162,7 +162,7 @@ namespace ExportTasks
                     var currentUserInfo = await qy.nQbPw();
 
                     string siteName = currentUserInfo?.Title ?? string.Empty;
-                    var currentUserProperties = await qy.__n854c2fbd479c8e17f780c9db();
+                    var currentUserProperties = await qy.GetEditorDetailsAsync();
 
                     string libraryTitle = currentUserProperties?.Title ?? string.Empty;
 

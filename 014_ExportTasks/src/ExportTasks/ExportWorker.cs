@@ -646,7 +646,7 @@ namespace ExportTasks
                     // Masking keeps the existing file and writes this version under an alternate
                     // name built from the list and folder titles and the version.
                     ItemDetails listDetails = await zo.nQbPw();
-                    ItemDetails folderDetails = await zo.__n854c2fbd479c8e17f780c9db();
+                    ItemDetails folderDetails = await zo.GetEditorDetailsAsync();
                     string fileName = string.Empty;
                     if (isZipped)
                     {
