@@ -270,7 +270,7 @@ namespace ExportApi
 
     public partial class ExportContext
     {
-        public Task<int> __ncae9a6ca594206e1d7cf8452() => GetLocaleIdAsync();
+        public Task<int> GetLcidAsync() => GetLocaleIdAsync();
     }
 }
 

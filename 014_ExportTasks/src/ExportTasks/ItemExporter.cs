@@ -110,7 +110,7 @@ namespace ExportTasks
 				// The time zone is loaded only once per exporter, even when both entry points run.
 				if (this.timeZoneId == -1)
 				{
-					this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
+					this.timeZoneId = await this.session.GetWeb().GetLcidAsync();
 				}
 
 				if(settings.csg)
@@ -134,7 +134,7 @@ namespace ExportTasks
 		{
 			if (this.timeZoneId == -1)
 			{
-				this.timeZoneId = await this.session.GetWeb().__ncae9a6ca594206e1d7cf8452();
+				this.timeZoneId = await this.session.GetWeb().GetLcidAsync();
 			}
 
 			ExportBatch batch = await GetVersionsAsync(session.__n75d6f53eed260574c386292f());

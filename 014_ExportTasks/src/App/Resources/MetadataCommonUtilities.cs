@@ -546,7 +546,7 @@ namespace App.Resources
                 // The second argument false tells CultureInfo not to use the user's overrides, so
                 // the number format comes only from the culture itself. An unknown culture name
                 // throws, and the catch below logs it.
-                System.Globalization.CultureInfo cultureInfo = new System.Globalization.CultureInfo(Field.GetOwnerList().GetWeb().__ncae9a6ca594206e1d7cf8452().Result, false);
+                System.Globalization.CultureInfo cultureInfo = new System.Globalization.CultureInfo(Field.GetOwnerList().GetWeb().GetLcidAsync().Result, false);
                 if (Field.hXm86())
                 {
                     double result = 0.0;
