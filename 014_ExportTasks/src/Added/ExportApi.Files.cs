@@ -265,7 +265,7 @@ namespace ExportApi
     public partial class ExportOptions
     {
         /// <summary>The locale id (LCID) of the list's web.</summary>
-        public Task<int> __n1485d117d4eabeb90db4d9f5() => GetWeb().GetLocaleIdAsync();
+        public Task<int> GetWebLocaleIdAsync() => GetWeb().GetLocaleIdAsync();
     }
 
     public partial class ExportContext
