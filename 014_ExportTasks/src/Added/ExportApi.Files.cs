@@ -585,7 +585,7 @@ namespace ExportApi
         public string GetServerUrl() => Web.Url;
 
         /// <summary>The web's lists.</summary>
-        public Task<IList<ExportOptions>> GetTermsAsync() => __nd4324ff953f15c297ee8d603();
+        public Task<IList<ExportOptions>> GetTermsAsync() => GetWebListsAsync();
 
         /// <summary>The web's sub-webs.</summary>
         public Task<IList<ExportContext>> GetChildrenAsync() => GetSubwebsAsync();

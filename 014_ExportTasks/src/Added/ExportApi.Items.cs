@@ -325,7 +325,7 @@ namespace ExportApi
     public partial class ExportContext
     {
         /// <summary>The web's lists, read.</summary>
-        public async Task<IList<ExportOptions>> __nd4324ff953f15c297ee8d603()
+        public async Task<IList<ExportOptions>> GetWebListsAsync()
         {
             var ids = new List<Guid>();
             using (ClientContext context = Web.Context.CreateClientContext(Web.Url))

@@ -49,7 +49,7 @@ namespace ExportTasks
                         return;
                     }
                     ExportHooks.Wziv9Z();
-                    var items = await source.__nd4324ff953f15c297ee8d603();
+                    var items = await source.GetWebListsAsync();
                     foreach (var item in items)
                     {
                         if (!exporter.csg)
