@@ -211,7 +211,7 @@ namespace ExportApi
             }
         }
 
-        public bool __n9afca96bf8fef3caf44db30a(string webUrl, string fileUrl, bool binary, string version, Stream stream) => DownloadFile(webUrl, fileUrl, binary, version, stream);
+        public bool DownloadWebFile(string webUrl, string fileUrl, bool binary, string version, Stream stream) => DownloadFile(webUrl, fileUrl, binary, version, stream);
     }
 
     public partial class ExportContext

@@ -476,7 +476,7 @@ namespace ExportTasks
                 // Assumes fileUrl starts with siteUrl; a shorter result throws and is reported as
                 // a failed download.
                 relativeUrl = fileUrl.Substring(siteUrl.Length).TrimStart('/');
-                isDownloaded = qz.__n9afca96bf8fef3caf44db30a(siteUrl, relativeUrl, true, method, fileStream);
+                isDownloaded = qz.DownloadWebFile(siteUrl, relativeUrl, true, method, fileStream);
             }
             catch (Exception ex)
             {

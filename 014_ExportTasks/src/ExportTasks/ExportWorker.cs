@@ -554,7 +554,7 @@ namespace ExportTasks
                 itemPath = await zo.GetServerRelativePath();
                 string version = zp.xWEF7();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
-                written = zo.GetHooks().__n9afca96bf8fef3caf44db30a(webUrl, relativeUrl, true, version, stream);
+                written = zo.GetHooks().DownloadWebFile(webUrl, relativeUrl, true, version, stream);
             }
             catch (Exception ex)
             {
