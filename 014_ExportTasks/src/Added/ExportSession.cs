@@ -81,7 +81,7 @@ namespace MetadataFileWriters
             SetColumnNames(columns);
         }
 
-        internal void __n90dd891502a5d92ad12ab0c9(List<string> columns) => WriteColumnHeaders(columns);
+        internal void WriteHeaderRow(List<string> columns) => WriteColumnHeaders(columns);
 
         internal abstract void WriteRows(Dictionary<string, Dictionary<string, string>> rows, List<string> columns);
 

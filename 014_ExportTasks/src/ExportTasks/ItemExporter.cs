@@ -341,7 +341,7 @@ namespace ExportTasks
 
 				this.metadataWriter.__n3490c1a347ba8d77934dddb4();
 
-				this.metadataWriter.__n90dd891502a5d92ad12ab0c9(this.exporter.ColumnInternalNamesList);
+				this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
 				// Maps the temporary file to its final folder; FinalizeExport reads this entry to
 				// create the folder before the move. TryAdd keeps the first mapping if the key is
@@ -1058,7 +1058,7 @@ namespace ExportTasks
 
 					this.metadataWriter.__n3490c1a347ba8d77934dddb4();
 
-					this.metadataWriter.__n90dd891502a5d92ad12ab0c9(this.exporter.ColumnInternalNamesList);
+					this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
 					this.settings.crr.TryAdd(metadataWriter.cpx, this.metadataPath);
 				}
