@@ -382,7 +382,7 @@ namespace ExportApi
             }
         }
 
-        public bool __n7b5f7f6f439c2f30bd56cdbf() => Settings.EnableVersioning;
+        public bool IsVersioningEnabled() => Settings.EnableVersioning;
 
         public bool __ne8c9393ff2519c6b3e0ef511() => Settings.EnableMinorVersions;
 
