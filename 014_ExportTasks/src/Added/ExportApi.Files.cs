@@ -334,7 +334,7 @@ namespace ExportApi
         public ExportContext GetWeb() => GetList().GetWeb();
 
         /// <summary>Whether the item breaks permission inheritance.</summary>
-        public Task<bool> __n4fa81ef9ed39e17295426489() => Target.IsUnique;
+        public Task<bool> HasUniquePermissionsAsync() => Target.IsUnique;
 
         /// <summary>The item's sharing links (by kind), read through the client object model.</summary>
         public Dictionary<string, string> GetSharingLinks() => Target.GetSharingLinks();

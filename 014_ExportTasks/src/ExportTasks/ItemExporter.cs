@@ -212,7 +212,7 @@ namespace ExportTasks
 									// column is still written, but always empty.
 									if (this.version.__nb51a80b70327edd44be69cbd() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
 									{
-										inheritedValue = (await this.session.__n4fa81ef9ed39e17295426489()) ? StringTable.Τ() : StringTable.Υ();
+										inheritedValue = (await this.session.HasUniquePermissionsAsync()) ? StringTable.Τ() : StringTable.Υ();
 									}
 
 									fields.Add(StringTable.Φ(), inheritedValue);
@@ -997,7 +997,7 @@ namespace ExportTasks
 
 							if (this.version.__nb51a80b70327edd44be69cbd() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
 							{
-								inheritedProperty = (await this.session.__n4fa81ef9ed39e17295426489()) ? StringTable.Τ() : StringTable.Υ();
+								inheritedProperty = (await this.session.HasUniquePermissionsAsync()) ? StringTable.Τ() : StringTable.Υ();
 							}
 							
 							fields.Add(StringTable.Φ(), inheritedProperty);
