@@ -73,7 +73,7 @@ namespace MetadataFileWriters
 
         internal void Initialize() => BeginSheet();
 
-        internal void __n3490c1a347ba8d77934dddb4() => Initialize();
+        internal void StartSheet() => Initialize();
 
         internal void WriteColumnHeaders(List<string> columns)
         {

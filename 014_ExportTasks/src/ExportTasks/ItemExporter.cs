@@ -339,7 +339,7 @@ namespace ExportTasks
 
 				this.OpenMetadataFile();
 
-				this.metadataWriter.__n3490c1a347ba8d77934dddb4();
+				this.metadataWriter.StartSheet();
 
 				this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
@@ -1056,7 +1056,7 @@ namespace ExportTasks
 
 					this.OpenMetadataFile();
 
-					this.metadataWriter.__n3490c1a347ba8d77934dddb4();
+					this.metadataWriter.StartSheet();
 
 					this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
