@@ -388,7 +388,7 @@ namespace ExportApi
 
         public bool rlHaW() => Settings.EnableModeration;
 
-        public bool __n33654eb28ecc9a8592229a7c() => Settings.ForceCheckout;
+        public bool RequiresCheckout() => Settings.ForceCheckout;
 
         public bool gZyGOZ() => Settings.Hidden;
 

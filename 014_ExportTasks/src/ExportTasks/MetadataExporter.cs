@@ -44,7 +44,7 @@ namespace ExportTasks
 				// seen. Later runs refresh only the csb row, so detail rows are never duplicated.
 				if (dataRow == null)
 				{
-					yd.csb.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.__n33654eb28ecc9a8592229a7c(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
+					yd.csb.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
 					// With None, no csc rows are added, but shqTH still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
@@ -141,7 +141,7 @@ namespace ExportTasks
 						currentList.IsVersioningEnabled(),
 						currentList.__ne8c9393ff2519c6b3e0ef511(),
 						currentList.rlHaW(),
-						currentList.__n33654eb28ecc9a8592229a7c(),
+						currentList.RequiresCheckout(),
 						true,
 						string.Empty
 					};
