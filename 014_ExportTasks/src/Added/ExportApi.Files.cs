@@ -168,7 +168,7 @@ namespace ExportApi
         public Task<ExportFile> GetExportItemAsync() => Task.FromResult(this);
 
         /// <summary>A version label as a version id (ParseVersion).</summary>
-        public static double __nefbfe295abb4f21f3c1d6fc4(string label) => ParseVersion(label);
+        public static double ParseVersionLabel(string label) => ParseVersion(label);
     }
 
     public partial class ExportItem
