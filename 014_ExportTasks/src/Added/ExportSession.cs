@@ -69,7 +69,7 @@ namespace MetadataFileWriters
         /// <summary>Reopens the copied file to add rows; the spreadsheet writer does it in EndWorkbook.</summary>
         internal virtual void OpenForAppend() => EndWorkbook();
 
-        internal void __nd56588bb5b20796472cad59c() => OpenForAppend();
+        internal void ReopenForAppend() => OpenForAppend();
 
         internal void Initialize() => BeginSheet();
 

@@ -714,7 +714,7 @@ namespace ExportTasks
 				{
 					if (LongPathFile.CopyFile(this.metadataFilePath, metadataWriter.cpx))
 					{
-						metadataWriter.__nd56588bb5b20796472cad59c();
+						metadataWriter.ReopenForAppend();
 					}
 				}
 				else
