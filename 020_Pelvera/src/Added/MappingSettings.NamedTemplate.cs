@@ -10,7 +10,7 @@ namespace Pelvera.DocKIT.Controls
             return LoadTemplate(templateName);
         }
 
-        public static bool __nd39fa7d206e9ddfb1a64164c(string templateName)
+        public static bool IsTemplateSaved(string templateName)
         {
             return TemplateExists(templateName);
         }

@@ -108,7 +108,7 @@ Public Class MappingDestinationDialog
             MessageBox.Show(Me, String.Format(FormulaStrings.cal(), FormulaStrings.dof()), FormulaStrings.doa(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Else
             'ask before overwriting an existing mapping profile
-            If isFromMapProfile And MappingSettings.__nd39fa7d206e9ddfb1a64164c(name) Then
+            If isFromMapProfile And MappingSettings.IsTemplateSaved(name) Then
                 Dim answer As DialogResult = MessageBox.Show(FormulaStrings.dog() & name & FormulaStrings.doh(), FormulaStrings.btg(), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 If answer = Windows.Forms.DialogResult.Yes Then
                     okClick = True
