@@ -91,7 +91,7 @@ namespace ExportApi
 
         public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
 
-        public Task<Guid> __nc5bca4f5df17723aecacc474() => Target.UniqueId;
+        public Task<Guid> GetUniqueIdAsync() => Target.UniqueId;
 
         public string __n75d6f53eed260574c386292f() => Target.ID;
 

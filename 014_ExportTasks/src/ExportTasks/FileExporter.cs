@@ -32,7 +32,7 @@ namespace ExportTasks
             try
             {
                 this.CurrentItemName = this.tf.BYp5WZ();
-                System.Guid folderWebId = await this.tf.__nc5bca4f5df17723aecacc474();
+                System.Guid folderWebId = await this.tf.GetUniqueIdAsync();
                 this.LogGuid = folderWebId;
             
                 // A missing name is normalised to empty and logged as a warning; it does not stop
