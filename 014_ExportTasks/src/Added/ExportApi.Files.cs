@@ -340,7 +340,7 @@ namespace ExportApi
         public Dictionary<string, string> GetSharingLinks() => Target.GetSharingLinks();
 
         /// <summary>The values of the given columns of the item.</summary>
-        public async Task<Dictionary<ExportContext2, FieldCellValue>> __nb96cb649dcce06cb98d193f3(List<ExportContext2> columns)
+        public async Task<Dictionary<ExportContext2, FieldCellValue>> ReadFieldValuesAsync(List<ExportContext2> columns)
         {
             Dictionary<ExportContext2, FieldCellValue> values = await GetFieldValuesAsync();
             if (columns == null || columns.Count == 0)

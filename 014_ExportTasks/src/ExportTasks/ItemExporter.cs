@@ -928,7 +928,7 @@ namespace ExportTasks
 		{
 			try
 			{
-				return await session.__nb96cb649dcce06cb98d193f3(exporter.MetadataColumnItems);
+				return await session.ReadFieldValuesAsync(exporter.MetadataColumnItems);
 			}
 			catch (Exception ex)
 			{
