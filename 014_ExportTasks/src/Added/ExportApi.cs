@@ -206,7 +206,7 @@ namespace ExportApi
         // The names the site exporter logs a list by: its id and title.
         public Guid __n75d6f53eed260574c386292f() => List.ID;
 
-        public string __nb04be62f1fc5d5795a5df543() => List.Title;
+        public string GetListTitle() => List.Title;
 
         public int GetItemCount() => List.ItemCount;
 

@@ -89,7 +89,7 @@ namespace ExportTasks
                             // without stopping the run.
                             DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(),
                                 StringTable.ReadText283(), new string[] { ex.StackTrace, item.__n75d6f53eed260574c386292f().ToString(),
-                                    item.__nb04be62f1fc5d5795a5df543(), ex.Message });
+                                    item.GetListTitle(), ex.Message });
                         }
                     }
                 }
