@@ -98,7 +98,7 @@ namespace MetadataFileWriters
             EndDocument();
         }
 
-        internal void __n2372af2a9ce85e1406a08986() => CloseWriter();
+        internal void FinishWriting() => CloseWriter();
 
         /// <summary>The writers write through at once; nothing is held back.</summary>
         internal Task FlushAsync() => Task.CompletedTask;

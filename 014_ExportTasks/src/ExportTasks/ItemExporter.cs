@@ -890,7 +890,7 @@ namespace ExportTasks
 				// The target folder must exist before the move; this throws if the temporary file
 				// was never registered in InitializeExportAsync or ProcessFieldMapAsync.
 				LongPathFile2.CreateDirectory(settings.crr[metadataWriter.cpx]);
-				this.metadataWriter?.__n2372af2a9ce85e1406a08986();
+				this.metadataWriter?.FinishWriting();
 				this.spreadsheetWriter?.Save2();
 
 				if (LongPathFile.FileExists(this.metadataFilePath))
