@@ -49,7 +49,7 @@ namespace ExportApi
         }
 
         /// <summary>The file the version belongs to.</summary>
-        public ExportFile __n222cb78d8666b2386efba87b() => new ExportFile(Target.ContainingItem);
+        public ExportFile GetContainingFile() => new ExportFile(Target.ContainingItem);
 
         public long __naca6d4e37debfe7d592652fd() => Target.Size;
 

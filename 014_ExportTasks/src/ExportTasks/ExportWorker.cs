@@ -38,7 +38,7 @@ namespace ExportTasks
         {
             zp = item;
             task = exportTask;
-            zo = zp.__n222cb78d8666b2386efba87b();
+            zo = zp.GetContainingFile();
             statistics = task.Statistics;
         }
 
