@@ -14,7 +14,7 @@ namespace Pelvera.XPlica.Exporting.Model
         }
 
         /// <summary>SetSourceTaskName: the task this one was copied from.</summary>
-        public void __n5adfe51adffd5a27f516bbcb(string sourceTaskName)
+        public void SetSourceTaskName(string sourceTaskName)
         {
             SourceTaskName = sourceTaskName;
         }

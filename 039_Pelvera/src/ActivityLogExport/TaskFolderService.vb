@@ -33,7 +33,7 @@ Public Class TaskFolderService
             ' given the destination name.
             ltaskSettings = TaskSettings.__n7c6805c69d6f2747d1d935f8(sourceTaskName, ldefaultLookupTemplate)
             ltaskSettings.SetTaskName(destinationTaskName)
-            ltaskSettings.__n5adfe51adffd5a27f516bbcb(sourceTaskName)
+            ltaskSettings.SetSourceTaskName(sourceTaskName)
             ltaskSettings.ScheduleSettings.UserName = userName
             ltaskSettings.ScheduleSettings.Password = password
             ltaskSettings.ScheduleSettings.HasPasswordChanged = True
