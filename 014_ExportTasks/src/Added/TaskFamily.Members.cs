@@ -159,7 +159,7 @@ namespace ExportTasks
 
     internal partial class ItemExporter6
     {
-        internal App.Sharepoint.Export.ExportTarget nDxSL => CurrentItem;
+        internal App.Sharepoint.Export.ExportTarget TargetItem => CurrentItem;
 
         internal ExportContext2 OF86hZ => ItemDataRecord;
 

@@ -240,12 +240,12 @@ namespace ExportTasks
                 // In folder mode the path starts at the last '/' of the selected folder, so that
                 // folder's own name is kept as the top level. Without a selected folder it starts
                 // at index 0.
-                if (task.ExportSettings.nDxSL.HwngGZ == SharePointListExporter.ItemType.Folder)
+                if (task.ExportSettings.TargetItem.HwngGZ == SharePointListExporter.ItemType.Folder)
                 {
                     int startIndex = 0;
-                    if (task.ExportSettings.nDxSL.SWwCbZ != null)
+                    if (task.ExportSettings.TargetItem.SWwCbZ != null)
                     {
-                        startIndex = task.ExportSettings.nDxSL.SWwCbZ.GetServerRelativePath().LastIndexOf('/');
+                        startIndex = task.ExportSettings.TargetItem.SWwCbZ.GetServerRelativePath().LastIndexOf('/');
                     }
                     subFolder = itemPath.Substring(startIndex);
                     // If the trimmed path has no separator, LastIndexOf returns -1 and Substring
@@ -261,7 +261,7 @@ namespace ExportTasks
                     }
                 }
                 // Item mode always writes flat into the job folder.
-                if (task.ExportSettings.nDxSL.HwngGZ == SharePointListExporter.ItemType.Item)
+                if (task.ExportSettings.TargetItem.HwngGZ == SharePointListExporter.ItemType.Item)
                 {
                     subFolder = string.Empty;
                 }
@@ -270,9 +270,9 @@ namespace ExportTasks
                 // A configured field overrides the computed subfolder, but only when none of the
                 // four import restrictions is set. The subfolder then comes from that field's
                 // value for this item.
-                if (!task.ExportSettings.nDxSL.agr.ImportTopLevelOnly && !task.ExportSettings.nDxSL.agr.ImportWithFolderStructure && !task.ExportSettings.nDxSL.agr.ImportFolderStructureOnly && !task.ExportSettings.nDxSL.agr.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.nDxSL.ags))
+                if (!task.ExportSettings.TargetItem.agr.ImportTopLevelOnly && !task.ExportSettings.TargetItem.agr.ImportWithFolderStructure && !task.ExportSettings.TargetItem.agr.ImportFolderStructureOnly && !task.ExportSettings.TargetItem.agr.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.TargetItem.ags))
                 {
-                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.nDxSL.ags.Trim(), Convert.ToInt64(zo.__n75d6f53eed260574c386292f()));
+                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.ags.Trim(), Convert.ToInt64(zo.__n75d6f53eed260574c386292f()));
                     if (FileExporter.IsUnsafeRelativePath(subFolder.TrimStart(new char[1] { '\\' })))
                     {
                         throw new InvalidOperationException();
@@ -790,7 +790,7 @@ namespace ExportTasks
             {
                 // When no cache exists for this key, a new one is used for this call only. It is
                 // not stored in the session dictionary.
-                task.Session.t9ouSZ.TryGetValue(task.ExportSettings.nDxSL.XewKZ, out resolutionCaches);
+                task.Session.t9ouSZ.TryGetValue(task.ExportSettings.TargetItem.XewKZ, out resolutionCaches);
                 if (resolutionCaches == null)
                 {
                     resolutionCaches = new ResolutionCaches();
