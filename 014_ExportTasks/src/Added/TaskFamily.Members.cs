@@ -161,7 +161,7 @@ namespace ExportTasks
     {
         internal App.Sharepoint.Export.ExportTarget TargetItem => CurrentItem;
 
-        internal ExportContext2 OF86hZ => ItemDataRecord;
+        internal ExportContext2 RecordField => ItemDataRecord;
 
         internal MetadataRuleExporter2 nmo3w => RuleExporterProperty;
 
