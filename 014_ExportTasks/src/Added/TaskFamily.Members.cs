@@ -163,7 +163,7 @@ namespace ExportTasks
 
         internal ExportContext2 RecordField => ItemDataRecord;
 
-        internal MetadataRuleExporter2 nmo3w => RuleExporterProperty;
+        internal MetadataRuleExporter2 RuleExporter => RuleExporterProperty;
 
         internal System.Threading.Tasks.Task<ZipArchiveWriter> wf(string path) => GetOrLoadSite(path);
     }
