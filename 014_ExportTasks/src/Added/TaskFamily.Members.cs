@@ -253,7 +253,7 @@ namespace App.Sharepoint.Export
 
         internal Pelvera.SPListX.Exporting.Model.FolderOptions Options => FolderSettings;
 
-        internal ExportTasks.SharePointListExporter.ItemType HwngGZ => ItemKind;
+        internal ExportTasks.SharePointListExporter.ItemType TargetKind => ItemKind;
 
         internal ExportTasks.SharePointListExporter.ItemType Type => ItemKind;
 

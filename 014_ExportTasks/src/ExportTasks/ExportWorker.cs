@@ -240,7 +240,7 @@ namespace ExportTasks
                 // In folder mode the path starts at the last '/' of the selected folder, so that
                 // folder's own name is kept as the top level. Without a selected folder it starts
                 // at index 0.
-                if (task.ExportSettings.TargetItem.HwngGZ == SharePointListExporter.ItemType.Folder)
+                if (task.ExportSettings.TargetItem.TargetKind == SharePointListExporter.ItemType.Folder)
                 {
                     int startIndex = 0;
                     if (task.ExportSettings.TargetItem.SWwCbZ != null)
@@ -261,7 +261,7 @@ namespace ExportTasks
                     }
                 }
                 // Item mode always writes flat into the job folder.
-                if (task.ExportSettings.TargetItem.HwngGZ == SharePointListExporter.ItemType.Item)
+                if (task.ExportSettings.TargetItem.TargetKind == SharePointListExporter.ItemType.Item)
                 {
                     subFolder = string.Empty;
                 }

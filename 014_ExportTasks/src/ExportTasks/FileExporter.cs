@@ -118,7 +118,7 @@ namespace ExportTasks
                     // the parent's own path.
                     string relativeWebUrl = await this.tf.GetServerRelativePath();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
-                    if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
+                    if (this.Settings.CurrentItem.TargetKind == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
                         // that escaped characters match the stored ObjectUrl value.
@@ -370,7 +370,7 @@ namespace ExportTasks
                 // For a folder item with root-folder creation turned off, the path is rebuilt from
                 // the item's parent URL (rootWeb up to its last '/'), replacing whatever was
                 // chosen above.
-                if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
+                if (this.Settings.CurrentItem.TargetKind == ExportTasks.SharePointListExporter.ItemType.Folder)
                 {
                     if (!ExportTasks.SharePointListExporter.TaskSettings.FolderOptions.CreateRootFolder)
                     {
@@ -381,7 +381,7 @@ namespace ExportTasks
                 
                 // Plain items always go straight into the base folder, overriding every earlier
                 // choice of webDirectory.
-                if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Item)
+                if (this.Settings.CurrentItem.TargetKind == ExportTasks.SharePointListExporter.ItemType.Item)
                 {
                     webDirectory = string.Empty;
                 }
