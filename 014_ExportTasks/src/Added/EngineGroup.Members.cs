@@ -86,7 +86,7 @@ namespace ExportTasks
             set { Result = value; }
         }
 
-        internal ConcurrentDictionary<int, ResolutionCaches> t9ouSZ => pageCaches;
+        internal ConcurrentDictionary<int, ResolutionCaches> ResolutionCachesByPage => pageCaches;
 
         internal ExtendedActionLogWriter ExtendedLog => extendedLog;
 

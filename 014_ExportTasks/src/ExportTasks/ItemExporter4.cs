@@ -131,8 +131,8 @@ namespace ExportTasks
             try
             {
                 // TryGetValue leaves combining null when the key is missing, and the next check
-                // replaces it with an empty cache. The new cache is not stored back into t9ouSZ.
-                this.exporter.t9ouSZ.TryGetValue(this.target.Index, out this.combining);
+                // replaces it with an empty cache. The new cache is not stored back into ResolutionCachesByPage.
+                this.exporter.ResolutionCachesByPage.TryGetValue(this.target.Index, out this.combining);
                 if (this.combining == null)
                 {
                     this.combining = new ResolutionCaches();
