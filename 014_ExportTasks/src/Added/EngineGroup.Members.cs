@@ -5,7 +5,7 @@
 //   cry, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
 //   crx, SecondaryQueue          -> the record processor (resolved targets that are only counted)
-//   csa/csb/csc/csd/shqTH/cse    -> the metadata data set and its list, column, flag, view and extra tables
+//   csa/csb/csc/csd/ViewTable/cse    -> the metadata data set and its list, column, flag, view and extra tables
 //   csf/slvhnZ/PMp4rZ            -> the result data set and its summary and list tables
 //   unHF7Z                       -> the activity folder; csg -> CanContinue; crq -> the run's account
 using System;
@@ -40,7 +40,7 @@ namespace ExportTasks
 
         internal DataTable csd => flagMetadataTable;
 
-        internal DataTable shqTH => viewMetadataTable;
+        internal DataTable ViewTable => viewMetadataTable;
 
         internal DataTable cse => extraMetadataTable;
 

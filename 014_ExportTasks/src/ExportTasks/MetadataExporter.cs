@@ -45,7 +45,7 @@ namespace ExportTasks
 				if (dataRow == null)
 				{
 					yd.csb.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
-					// With None, no csc rows are added, but shqTH still gets a row for every
+					// With None, no csc rows are added, but ViewTable still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
 					{
@@ -103,7 +103,7 @@ namespace ExportTasks
 					}
 					foreach (ExportApi.ExportContext2 item9 in list)
 					{
-						yd.shqTH.Rows.Add(text3, item9.GetDisplayName(), item9.GetFieldTypeName());
+						yd.ViewTable.Rows.Add(text3, item9.GetDisplayName(), item9.GetFieldTypeName());
 					}
 					// Each configured filter field with no list field of the same display name
 					// (ignoring case) is recorded in cse.
@@ -128,7 +128,7 @@ namespace ExportTasks
 					yd.csb.AcceptChanges();
 					yd.csc.AcceptChanges();
 					yd.csd.AcceptChanges();
-					yd.shqTH.AcceptChanges();
+					yd.ViewTable.AcceptChanges();
 					yd.cse.AcceptChanges();
 				}
 				else
