@@ -6,7 +6,7 @@
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
 //   crx, SecondaryQueue          -> the record processor (resolved targets that are only counted)
 //   csa/csb/csc/csd/ViewTable/cse    -> the metadata data set and its list, column, flag, view and extra tables
-//   csf/slvhnZ/PMp4rZ            -> the result data set and its summary and list tables
+//   csf/slvhnZ/ListResultRows            -> the result data set and its summary and list tables
 //   unHF7Z                       -> the activity folder; csg -> CanContinue; crq -> the run's account
 using System;
 using System.Collections.Concurrent;
@@ -48,7 +48,7 @@ namespace ExportTasks
 
         internal DataTable slvhnZ => resultSummaryTable;
 
-        internal DataTable PMp4rZ => resultListTable;
+        internal DataTable ListResultRows => resultListTable;
 
         internal string crq => sourceDomain;
 

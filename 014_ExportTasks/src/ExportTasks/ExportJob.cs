@@ -71,7 +71,7 @@ namespace ExportTasks
 				{
 					// The URL is stored lower-cased, so URLs that differ only by letter case
 					// produce the same value.
-					State.ListRow = xb.PMp4rZ.Rows.Add(State.ListIndex, State.ListUrl.ToLower(), State.ListTitle, State.ListName, State.ListType, State.ListViews, State.CreatedTicks, State.EndedTicks, State.ViewCount, State.FieldCount, State.RowCount, State.ItemTotal, State.PageCount, State.ErrorCount, State.SkippedCount, State.ColumnCount, State.FolderCount, State.DepthLevel, State.Revision, State.ExportOrder, State.Summary, State.Notes, State.Result, State.Comment);
+					State.ListRow = xb.ListResultRows.Rows.Add(State.ListIndex, State.ListUrl.ToLower(), State.ListTitle, State.ListName, State.ListType, State.ListViews, State.CreatedTicks, State.EndedTicks, State.ViewCount, State.FieldCount, State.RowCount, State.ItemTotal, State.PageCount, State.ErrorCount, State.SkippedCount, State.ColumnCount, State.FolderCount, State.DepthLevel, State.Revision, State.ExportOrder, State.Summary, State.Notes, State.Result, State.Comment);
 					// SavedListName and OutputName are set only when the row is first created,
 					// never on later updates.
 					State.SavedListName = State.ListName;
@@ -108,7 +108,7 @@ namespace ExportTasks
 						State.Comment
 					};
 				}
-				xb.PMp4rZ.AcceptChanges();
+				xb.ListResultRows.AcceptChanges();
 				// csf is accepted as well because WriteDataSetToFile serialises csf.
 				xb.csf.AcceptChanges();
 			}
