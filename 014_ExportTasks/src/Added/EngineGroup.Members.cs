@@ -7,7 +7,7 @@
 //   crx, SecondaryQueue          -> the record processor (resolved targets that are only counted)
 //   csa/csb/csc/csd/ViewTable/cse    -> the metadata data set and its list, column, flag, view and extra tables
 //   csf/slvhnZ/ListResultRows            -> the result data set and its summary and list tables
-//   unHF7Z                       -> the activity folder; csg -> CanContinue; crq -> the run's account
+//   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; crq -> the run's account
 using System;
 using System.Collections.Concurrent;
 using System.Data;
@@ -54,7 +54,7 @@ namespace ExportTasks
 
         internal bool csg => CanContinue;
 
-        internal static string unHF7Z => ActivityFolder;
+        internal static string ActivityFolderPath => ActivityFolder;
 
         // The names ItemExporter6 uses: the per-row caches, the open metadata files by list and their final paths,
         // whether the run goes on, the statistics log, the per-site recorder, and the folder of files in progress.

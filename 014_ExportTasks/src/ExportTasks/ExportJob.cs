@@ -121,7 +121,7 @@ namespace ExportTasks
 		{
 			try
 			{
-				string path = SharePointListExporter.unHF7Z + StringTable.DecodeAt10786Len50();
+				string path = SharePointListExporter.ActivityFolderPath + StringTable.DecodeAt10786Len50();
 				// Truncate is used when the file exists and Create otherwise, so the whole
 				// previous content is replaced.
 				using (FileStream fileStream = new FileStream(path, File.Exists(path) ? FileMode.Truncate : FileMode.Create, FileAccess.Write))

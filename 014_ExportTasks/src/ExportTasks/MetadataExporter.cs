@@ -157,7 +157,7 @@ namespace ExportTasks
 		private async Task WriteXmlAsync()
 		{
 			await currentList.GetServerRelativePath();
-			string path = SharePointListExporter.unHF7Z + StringTable.ReadText286();
+			string path = SharePointListExporter.ActivityFolderPath + StringTable.ReadText286();
 			try
 			{
 				// The file is truncated or created, so earlier content never remains.
