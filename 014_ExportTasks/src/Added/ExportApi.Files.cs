@@ -59,7 +59,7 @@ namespace ExportApi
         /// <summary>The version's id (512 per major version).</summary>
         public double __n75d6f53eed260574c386292f() => Target.ID;
 
-        public string xWEF7() => Target.VersionString;
+        public string GetVersionLabel() => Target.VersionString;
 
         public string GetCreated() => Target.Created;
 

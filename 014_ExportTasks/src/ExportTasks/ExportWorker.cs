@@ -77,7 +77,7 @@ namespace ExportTasks
                     // sets. For non-library lists it stays empty.
                     if (IsVersionSelected())
                     {
-                        task.VersionMap.Add(zp.__n75d6f53eed260574c386292f().ToString(), zp.xWEF7());
+                        task.VersionMap.Add(zp.__n75d6f53eed260574c386292f().ToString(), zp.GetVersionLabel());
                         if (SharePointListExporter.TaskSettings.FileOptions.ExportPhysicalFile)
                         {
                             if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
@@ -213,12 +213,12 @@ namespace ExportTasks
             try
             {
                 string itemPath = await zo.GetServerRelativePath();
-                string versionFolder = task.Context.GetVersionFolderName(zp.xWEF7());
+                string versionFolder = task.Context.GetVersionFolderName(zp.GetVersionLabel());
                 bool useVersionFileName = false;
                 string versionFileName = string.Empty;
                 if (SharePointListExporter.TaskSettings.FileOptions.VersionFileOption)
                 {
-                    versionFileName = task.Context.GetCustomVersionFileName(task.ItemName, zp.xWEF7());
+                    versionFileName = task.Context.GetCustomVersionFileName(task.ItemName, zp.GetVersionLabel());
                     useVersionFileName = true;
                 }
                 string destinationFolder = string.Empty;
@@ -552,7 +552,7 @@ namespace ExportTasks
             {
                 webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 itemPath = await zo.GetServerRelativePath();
-                string version = zp.xWEF7();
+                string version = zp.GetVersionLabel();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
                 written = zo.GetHooks().DownloadWebFile(webUrl, relativeUrl, true, version, stream);
             }
@@ -652,7 +652,7 @@ namespace ExportTasks
                     {
                         List<string> writtenEntries = task.ZipWriter.WrittenEntries;
                         string itemPath = await zo.GetServerRelativePath();
-                        fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.xWEF7(), ZipArchiveWriter.NormalizeEntryName(entryName));
+                        fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.GetVersionLabel(), ZipArchiveWriter.NormalizeEntryName(entryName));
                         fileName = fileName.Trim();
                         // The zipped alternate name takes its extension from the server file name,
                         // not from entryName.
@@ -660,7 +660,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.xWEF7());
+                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.GetVersionLabel());
                         targetPath = task.Context.GetUniqueFilePath(targetPath, folder, alternateName);
                     }
                 }
@@ -730,21 +730,21 @@ namespace ExportTasks
             {
                 ExportedFileInfo folderEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.xWEF7(),
+                    LocalPath = zp.GetVersionLabel(),
                     ServerUrl = StringTable.ReadText352(),
                     FolderName = HttpUtility.UrlDecode(itemUrl.Substring(0, itemUrl.LastIndexOf('/')))
                 };
                 task.ActionItems.Add(folderEntry);
                 ExportedFileInfo urlEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.xWEF7(),
+                    LocalPath = zp.GetVersionLabel(),
                     ServerUrl = StringTable.Π(),
                     FolderName = HttpUtility.UrlDecode(itemUrl)
                 };
                 task.ActionItems.Add(urlEntry);
                 ExportedFileInfo pathEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.xWEF7(),
+                    LocalPath = zp.GetVersionLabel(),
                     ServerUrl = StringTable.Σ(),
                     FolderName = ((zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
                 };
@@ -767,7 +767,7 @@ namespace ExportTasks
                     ActionSourceBaseURL = fileStatistics.Path,
                     ActionItemName = task.ItemName,
                     ActionDestination = targetPath,
-                    ActionFileVersion = zp.xWEF7(),
+                    ActionFileVersion = zp.GetVersionLabel(),
                     ActionFileSize = fileStatistics.ByteCount.ToString(),
                     ActionResult = fileStatistics.Revision,
                     ActionRemarks = fileStatistics.Owner,
@@ -808,7 +808,7 @@ namespace ExportTasks
                 exportStatistics.ListDescription = fileStatistics.Tag;
                 exportStatistics.SiteTitle = targetPath;
                 exportStatistics.OutputFolder = fileStatistics.ByteCount.ToString();
-                exportStatistics.SiteUrl = zp.xWEF7();
+                exportStatistics.SiteUrl = zp.GetVersionLabel();
                 exportStatistics.Status = zo.__n75d6f53eed260574c386292f();
                 exportStatistics.ListUrl = task.ItemName;
                 exportStatistics.Level = 0;
