@@ -54,7 +54,7 @@ namespace ExportApi
         public long __naca6d4e37debfe7d592652fd() => Target.Size;
 
         /// <summary>The version's address.</summary>
-        public string x4GjlZ() => Target.VersionUrl;
+        public string GetVersionUrl() => Target.VersionUrl;
 
         /// <summary>The version's id (512 per major version).</summary>
         public double __n75d6f53eed260574c386292f() => Target.ID;

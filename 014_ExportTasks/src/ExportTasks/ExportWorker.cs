@@ -55,7 +55,7 @@ namespace ExportTasks
                     Interlocked.Add(ref task.ExportSettings.ItemDataRecord.TotalSize, fileStatistics.ByteCount);
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
-                    sourceUrl = zp.x4GjlZ();
+                    sourceUrl = zp.GetVersionUrl();
                     string webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                     string itemPath = await zo.GetServerRelativePath();
                     // Without an item path the version is marked failed and the method returns
@@ -416,7 +416,7 @@ namespace ExportTasks
                                 {
                                     if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
                                     }
                                     else
                                     {
@@ -430,7 +430,7 @@ namespace ExportTasks
                             {
                                 if (await WriteContentAsync(stream))
                                 {
-                                    DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                    DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
                                 }
                                 else
                                 {
@@ -444,13 +444,13 @@ namespace ExportTasks
                                 // ResponseHeadersRead lets the body stream to disk without being
                                 // buffered in memory. A null or unsuccessful response falls back
                                 // to RPC.
-                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().mJyn2(zp.x4GjlZ(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().mJyn2(zp.GetVersionUrl(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                                 {
                                     if (httpResponseMessage == null)
                                     {
                                         if (await WriteContentAsync(stream))
                                         {
-                                            DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                            DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
                                         }
                                         else
                                         {
@@ -465,7 +465,7 @@ namespace ExportTasks
                                     }
                                     else if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.x4GjlZ() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
                                     }
                                     else
                                     {
@@ -481,7 +481,7 @@ namespace ExportTasks
                         {
                             DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText269(), new string[3]
                             {
-                                zp.x4GjlZ(),
+                                zp.GetVersionUrl(),
                                 StringTable.ReadText270(),
                                 ex.Message
                             });
@@ -679,7 +679,7 @@ namespace ExportTasks
                 // The row lookup uses the item id and the escaped source URL. Zero matches inserts
                 // a new row; otherwise the row is updated. Both commands bind the same six
                 // parameters.
-                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + zp.x4GjlZ() + StringTable.ReadText249()));
+                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + zp.GetVersionUrl() + StringTable.ReadText249()));
                 int count = 0;
                 int matches = await task.Session.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), delegate
                 {
@@ -690,7 +690,7 @@ namespace ExportTasks
                     string cmdText = string.Format(StringTable.ReadText250(), StringTable.з());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.x4GjlZ());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
@@ -705,7 +705,7 @@ namespace ExportTasks
                     string cmdText = string.Format(StringTable.ReadText255());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.x4GjlZ());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
