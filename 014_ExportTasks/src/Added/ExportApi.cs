@@ -255,7 +255,7 @@ namespace ExportApi
         // choices, currency locale.
         public string GetFieldTypeName() => Field.FieldType;
 
-        public FieldType vSjSN() => (FieldType)Field.FieldTypeKind;
+        public FieldType GetTypeKind() => (FieldType)Field.FieldTypeKind;
 
         public bool IsFieldHidden() => Field.Hidden;
 

@@ -759,7 +759,7 @@ namespace ExportTasks
 					}
 					else if (string.Equals(field.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase)
 						|| string.Equals(field.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
-						|| field.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime)
+						|| field.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.DateTime)
 					{
 						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (dateFormat != null && !string.IsNullOrEmpty(dateFormat.customFormat))
@@ -816,7 +816,7 @@ namespace ExportTasks
 						TermPathMetadata termPath = new TermPathMetadata(field, result, exportTask.LogId);
 						result = termPath.Resolve();
 					}
-					else if (field.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
+					else if (field.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
 					{
 						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.GetDisplayName(), field.GetFieldTypeName());
 						if (choiceFormat != null && !string.IsNullOrEmpty(choiceFormat.customFormat))

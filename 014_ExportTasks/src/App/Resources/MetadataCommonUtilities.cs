@@ -39,7 +39,7 @@ namespace App.Resources
                 // For example, the field-type check for OutcomeChoice must run before Choice and
                 // MultiChoice, and type-name checks earlier in the chain take priority over later
                 // ones.
-                if (string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.GetFieldTypeName() == StringTable.ReadText416() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime))
+                if (string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(headerHandler.GetInternalName(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase) || (headerHandler.GetFieldTypeName() == StringTable.ReadText416() && headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.DateTime))
                 {
                     return new DateTimeMetadata(headerHandler, defaultValue, siteId, targetTimeZoneInfo, prefixCharacterForNumericValue, taskId);
                 }
@@ -51,19 +51,19 @@ namespace App.Resources
                 {
                     return new LookupResolver(headerHandler, termStore, cachedTaxonomyItems, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.OutcomeChoice)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.OutcomeChoice)
                 {
                     return new IndexPositionResolver(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.WorkflowStatus || headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.ModStat)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.WorkflowStatus || headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.ModStat)
                 {
                     return new IndexedItemMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Choice)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.Choice)
                 {
                     return new IndexMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
                 {
                     return new IndexedResolver(headerHandler, defaultValue, taskId);
                 }
@@ -79,11 +79,11 @@ namespace App.Resources
                 {
                     return new CurrencyMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Boolean)
+                if (headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.Boolean)
                 {
                     return new DateFormatMetadata(headerHandler, defaultValue, taskId);
                 }
-                if (headerHandler.GetFieldTypeName() == StringTable.Г() && headerHandler.vSjSN() == Microsoft.SharePoint.Client.FieldType.Note)
+                if (headerHandler.GetFieldTypeName() == StringTable.Г() && headerHandler.GetTypeKind() == Microsoft.SharePoint.Client.FieldType.Note)
                 {
                     return new FormattingResolver(headerHandler, defaultValue, taskId);
                 }
