@@ -95,7 +95,7 @@ namespace ExportApi
 
         public string __n75d6f53eed260574c386292f() => Target.ID;
 
-        public string tiEAWZ() => Target.UIVersionString;
+        public string GetUIVersionString() => Target.UIVersionString;
 
         public Task<IList<ExportVersion>> SLiTX() => GetVersionsAsync();
 

@@ -166,7 +166,7 @@ namespace ExportTasks
 
                     string libraryTitle = currentUserProperties?.Title ?? string.Empty;
 
-                    string maskedFilePath = _SubTask.Context.abg(localFilePath, serverRelativePath, siteName, libraryTitle, qy.tiEAWZ());
+                    string maskedFilePath = _SubTask.Context.abg(localFilePath, serverRelativePath, siteName, libraryTitle, qy.GetUIVersionString());
                     localFilePath = _SubTask.Context.mNqkH(localFilePath, _DestinationFolder, maskedFilePath);
 
                     currentUserInfo = null;
@@ -214,7 +214,7 @@ namespace ExportTasks
                 // Name is the text after the last slash; with no slash the whole path is used.
                 logEntry.ActionItemName = _FilePath.Substring(_FilePath.LastIndexOf('/') + 1);
                 logEntry.ActionDestination = _LocalFilePath;
-                logEntry.ActionFileVersion = qy.tiEAWZ();
+                logEntry.ActionFileVersion = qy.GetUIVersionString();
                 logEntry.ActionFileSize = _FileSize.ToString();
                 logEntry.ActionResult = _HyperActionRow.Revision;
                 logEntry.ActionRemarks = _HyperActionRow.Owner;
@@ -247,7 +247,7 @@ namespace ExportTasks
                 _FileUpdateRow.Tag = loginName;
                 _FileUpdateRow.SiteTitle = _LocalFilePath;
                 _FileUpdateRow.OutputFolder = _FileSize.ToString();
-                _FileUpdateRow.SiteUrl = qy.tiEAWZ();
+                _FileUpdateRow.SiteUrl = qy.GetUIVersionString();
                 _FileUpdateRow.Status = qy.__n75d6f53eed260574c386292f();
                 _FileUpdateRow.ListUrl = _SubTask.ItemName;
                 _FileUpdateRow.ListDescription = _HyperActionRow.Path;

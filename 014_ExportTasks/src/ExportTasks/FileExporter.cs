@@ -67,7 +67,7 @@ namespace ExportTasks
                 System.Uri siteUri = new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863());
                 string folderUrl = await this.tf.GetServerRelativePath();
                 this.SourceAddress = Converters.TextConverter.BuildKey(siteUri, folderUrl);
-                this.Author = ExportApi.ExportFile.ParseVersionLabel(this.tf.tiEAWZ()).ToString();
+                this.Author = ExportApi.ExportFile.ParseVersionLabel(this.tf.GetUIVersionString()).ToString();
                 System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.ItemCount);
                 System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ItemTotal);
             }
