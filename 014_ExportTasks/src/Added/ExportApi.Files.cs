@@ -30,7 +30,7 @@ namespace ExportApi
 
         public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
 
-        public bool JITfJ(FeatureSupported feature) => Target.HasSupport((SPAttachmentCache.FeatureSupported)feature);
+        public bool SupportsFeature(FeatureSupported feature) => Target.HasSupport((SPAttachmentCache.FeatureSupported)feature);
 
         /// <summary>Copies the attachment's content to the stream; false when the handler can't.</summary>
         public Task<bool> Ro0rW(Stream stream) => Target.CopyToAsync(stream);
@@ -63,7 +63,7 @@ namespace ExportApi
 
         public string GetCreated() => Target.Created;
 
-        public bool JITfJ(FeatureSupported feature) => Target.HasSupport((SPItemVersionCache.FeatureSupported)feature);
+        public bool SupportsFeature(FeatureSupported feature) => Target.HasSupport((SPItemVersionCache.FeatureSupported)feature);
 
         public Task<bool> Ro0rW(Stream stream) => Target.CopyToAsync(stream);
     }

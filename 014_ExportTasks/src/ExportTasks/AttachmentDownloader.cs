@@ -326,7 +326,7 @@ namespace ExportTasks
                         // The routes are tried in order: the file's own stream copy when
                         // supported, the legacy route when preferred or when the path matches an
                         // excluded suffix, otherwise HTTP GET streamed from the headers.
-                        if (qx.JITfJ(default(ExportApi.ExportAttachment.FeatureSupported)))
+                        if (qx.SupportsFeature(default(ExportApi.ExportAttachment.FeatureSupported)))
                         {
                             if (!await qx.Ro0rW(fileStream))
                             {

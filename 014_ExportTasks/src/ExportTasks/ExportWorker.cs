@@ -410,7 +410,7 @@ namespace ExportTasks
                             // When the item supports the direct copy, that is tried first. The RPC
                             // write through WriteContentAsync is the fallback when it returns
                             // false.
-                            if (zp.JITfJ(ExportVersion.FeatureSupported.Set))
+                            if (zp.SupportsFeature(ExportVersion.FeatureSupported.Set))
                             {
                                 if (!await zp.Ro0rW(stream))
                                 {
