@@ -33,7 +33,7 @@ namespace ExportApi
         public bool SupportsFeature(FeatureSupported feature) => Target.HasSupport((SPAttachmentCache.FeatureSupported)feature);
 
         /// <summary>Copies the attachment's content to the stream; false when the handler can't.</summary>
-        public Task<bool> Ro0rW(Stream stream) => Target.CopyToAsync(stream);
+        public Task<bool> CopyContentToAsync(Stream stream) => Target.CopyToAsync(stream);
     }
 
     public class ExportVersion : ModelHandle<SPItemVersionCache>
@@ -65,7 +65,7 @@ namespace ExportApi
 
         public bool SupportsFeature(FeatureSupported feature) => Target.HasSupport((SPItemVersionCache.FeatureSupported)feature);
 
-        public Task<bool> Ro0rW(Stream stream) => Target.CopyToAsync(stream);
+        public Task<bool> CopyContentToAsync(Stream stream) => Target.CopyToAsync(stream);
     }
 }
 

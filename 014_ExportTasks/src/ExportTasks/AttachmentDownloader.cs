@@ -328,7 +328,7 @@ namespace ExportTasks
                         // excluded suffix, otherwise HTTP GET streamed from the headers.
                         if (qx.SupportsFeature(default(ExportApi.ExportAttachment.FeatureSupported)))
                         {
-                            if (!await qx.Ro0rW(fileStream))
+                            if (!await qx.CopyContentToAsync(fileStream))
                             {
                                 DownloadUsingFallback(fileStream);
                             }

@@ -412,7 +412,7 @@ namespace ExportTasks
                             // false.
                             if (zp.SupportsFeature(ExportVersion.FeatureSupported.Set))
                             {
-                                if (!await zp.Ro0rW(stream))
+                                if (!await zp.CopyContentToAsync(stream))
                                 {
                                     if (await WriteContentAsync(stream))
                                     {
