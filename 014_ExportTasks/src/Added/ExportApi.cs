@@ -69,7 +69,7 @@ namespace ExportApi
         /// batch.</summary>
         public static void BeforeExecution() => SPClaimsContext.WaitIfThrottled();
 
-        public static void Wziv9Z() => BeforeExecution();
+        public static void AwaitThrottling() => BeforeExecution();
 
         /// <summary>A finished task, for the steps that have nothing to wait for.</summary>
         public static Task CompletedTask => Task.CompletedTask;

@@ -370,7 +370,7 @@ namespace ExportTasks
                 if (canWrite)
                 {
                     LongPathFile2.CreateDirectory(folder);
-                    ExportHooks.Wziv9Z();
+                    ExportHooks.AwaitThrottling();
                     if (LongPathFile.FileExists(targetPath))
                     {
                         // With masking on, an existing file may only be replaced if its reserved

@@ -207,7 +207,7 @@ namespace ExportTasks
         {
             try
             {
-                ExportApi.ExportHooks.Wziv9Z();
+                ExportApi.ExportHooks.AwaitThrottling();
                 
                 System.Collections.Generic.IList<ExportApi.ExportVersion> versions = await this.tf.SLiTX();
                 // The file type is Binary when any versions exist and Ascii when there are none.

@@ -48,7 +48,7 @@ namespace ExportTasks
                     {
                         return;
                     }
-                    ExportHooks.Wziv9Z();
+                    ExportHooks.AwaitThrottling();
                     var items = await source.GetWebListsAsync();
                     foreach (var item in items)
                     {
