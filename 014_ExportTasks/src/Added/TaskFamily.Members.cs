@@ -294,7 +294,7 @@ namespace App.Resources
 
     public partial class PageTitleMetadata
     {
-        internal static string SiswNZ(string name, string value, string pattern, System.Collections.Concurrent.ConcurrentDictionary<int, ExportApi.ItemDetails> users) => GetSingleUserMetadata(name, value, pattern, users);
+        internal static string FormatSingleUser(string name, string value, string pattern, System.Collections.Concurrent.ConcurrentDictionary<int, ExportApi.ItemDetails> users) => GetSingleUserMetadata(name, value, pattern, users);
     }
 }
 

@@ -750,7 +750,7 @@ namespace ExportTasks
 							// An unmatched title gives a default entry, which is passed on as it
 							// stands.
 							var titleEntry = exporter.IdByTitle.FirstOrDefault(entry => entry.Key.Equals(valueText, StringComparison.InvariantCultureIgnoreCase));
-							result = PageTitleMetadata.SiswNZ(titleEntry.Key, titleEntry.Value.ToString(), titleFormat.customFormat, exporter.ItemsById);
+							result = PageTitleMetadata.FormatSingleUser(titleEntry.Key, titleEntry.Value.ToString(), titleFormat.customFormat, exporter.ItemsById);
 						}
 						else
 						{
@@ -791,7 +791,7 @@ namespace ExportTasks
 								foreach (string value in values)
 								{
 									var titleEntry = exporter.IdByTitle.FirstOrDefault(entry => entry.Key.Equals(value, StringComparison.InvariantCultureIgnoreCase));
-									formattedValue = PageTitleMetadata.SiswNZ(titleEntry.Key, titleEntry.Value.ToString(), lookupFormat.customFormat, exporter.ItemsById);
+									formattedValue = PageTitleMetadata.FormatSingleUser(titleEntry.Key, titleEntry.Value.ToString(), lookupFormat.customFormat, exporter.ItemsById);
 									combinedValue = string.Concat(combinedValue, formattedValue, StringTable.DecodeAt8610Len2());
 								}
 								// Removes the separator left after the last value.

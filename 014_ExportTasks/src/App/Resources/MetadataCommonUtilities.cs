@@ -364,7 +364,7 @@ namespace App.Resources
                     {
                         // This prepends the formatted entry the same way IndexedResolver does, so
                         // titles come out in reverse enumeration order.
-                        text = PageTitleMetadata.SiswNZ(keyValuePair.Key, keyValuePair.Value.ToString(), formatDetails.customFormat, ItemsById) + StringTable.DecodeAt8610Len2() + text + StringTable.DecodeAt8610Len2();
+                        text = PageTitleMetadata.FormatSingleUser(keyValuePair.Key, keyValuePair.Value.ToString(), formatDetails.customFormat, ItemsById) + StringTable.DecodeAt8610Len2() + text + StringTable.DecodeAt8610Len2();
                         text = text.TrimEnd(new char[] { ';' });
                     }
                 }
