@@ -79,7 +79,7 @@ namespace ExportTasks
 
         internal string GetMaskedFileName(string fileName, string fileUrl, string createdBy, string modifiedBy, string versionLabel) => BuildAlternateFileName(fileName, fileUrl, createdBy, modifiedBy, versionLabel);
 
-        internal string mNqkH(string filePath, string folderPath, string fileTitle) => GetUniqueFilePath(filePath, folderPath, fileTitle);
+        internal string BuildUniqueFilePath(string filePath, string folderPath, string fileTitle) => GetUniqueFilePath(filePath, folderPath, fileTitle);
 
         internal string GetMaskedFilePath(string filePath, string folderPath, string fileTitle) => GetUniqueFilePath(filePath, folderPath, fileTitle);
 

@@ -167,7 +167,7 @@ namespace ExportTasks
                     string libraryTitle = currentUserProperties?.Title ?? string.Empty;
 
                     string maskedFilePath = _SubTask.Context.abg(localFilePath, serverRelativePath, siteName, libraryTitle, qy.GetUIVersionString());
-                    localFilePath = _SubTask.Context.mNqkH(localFilePath, _DestinationFolder, maskedFilePath);
+                    localFilePath = _SubTask.Context.BuildUniqueFilePath(localFilePath, _DestinationFolder, maskedFilePath);
 
                     currentUserInfo = null;
                 }
