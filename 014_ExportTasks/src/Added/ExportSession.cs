@@ -1,7 +1,7 @@
 // The metadata file writer base MetadataFileWriters.ExportSession (missing from the first commit), written from its callers in
 // 014. The CSV, XML and spreadsheet writers each override the create, append, header and close steps under the
 // names of their own version (CreateFile/BeginDocument/BeginWorkbook, ...); the callers call the steps under the
-// names of theirs (Create/xSuCzZ, OpenForAppend/__nd565..., Initialize/__n3490..., WriteColumnHeaders/__n90dd...,
+// names of theirs (Create/CreateDocument, OpenForAppend/__nd565..., Initialize/__n3490..., WriteColumnHeaders/__n90dd...,
 // CloseWriter/__n2372...). Each step here runs every writer-side name, of which a writer overrides one.
 // ItemExporter6 calls the same class FileMetadataWriter (its workbook MetadataStream = SpreadsheetWriter2).
 using System.Collections.Generic;
@@ -64,7 +64,7 @@ namespace MetadataFileWriters
             BeginWorkbook();
         }
 
-        internal void xSuCzZ() => Create();
+        internal void CreateDocument() => Create();
 
         /// <summary>Reopens the copied file to add rows; the spreadsheet writer does it in EndWorkbook.</summary>
         internal virtual void OpenForAppend() => EndWorkbook();

@@ -719,7 +719,7 @@ namespace ExportTasks
 				}
 				else
 				{
-					metadataWriter.xSuCzZ();
+					metadataWriter.CreateDocument();
 				}
 			}
 			catch (Exception ex)
