@@ -568,7 +568,7 @@ namespace ExportApi
     public partial class ExportFile
     {
         /// <summary>The item's Related Items value (the items it points at, by web, list and id).</summary>
-        public string mZ7ug() => Target.RelatedItems;
+        public string GetRelatedItems() => Target.RelatedItems;
     }
 
     public partial class ExportOptions

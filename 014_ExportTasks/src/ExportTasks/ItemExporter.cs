@@ -812,7 +812,7 @@ namespace ExportTasks
 					{
 						// The term value comes from the item itself, not from the cell value
 						// passed in.
-						result = session.mZ7ug();
+						result = session.GetRelatedItems();
 						TermPathMetadata termPath = new TermPathMetadata(field, result, exportTask.LogId);
 						result = termPath.Resolve();
 					}
