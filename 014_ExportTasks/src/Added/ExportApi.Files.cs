@@ -192,7 +192,7 @@ namespace ExportApi
         /// <summary>A GET of the address with the signed-in context (the response is the caller's).</summary>
         public Task<System.Net.Http.HttpResponseMessage> GetAsync(string url, System.Net.Http.HttpCompletionOption completionOption, System.Threading.CancellationToken token) => Context.GetAsyncWithRetry(url, completionOption, token);
 
-        public Task<System.Net.Http.HttpResponseMessage> mJyn2(string url, System.Net.Http.HttpCompletionOption completionOption, System.Threading.CancellationToken token) => GetAsync(url, completionOption, token);
+        public Task<System.Net.Http.HttpResponseMessage> SendGetAsync(string url, System.Net.Http.HttpCompletionOption completionOption, System.Threading.CancellationToken token) => GetAsync(url, completionOption, token);
 
         /// <summary>
         /// Downloads a file of the web (its address relative to the web) into the stream; false when the server

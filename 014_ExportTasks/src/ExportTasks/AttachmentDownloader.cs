@@ -341,7 +341,7 @@ namespace ExportTasks
                         {
                             // ResponseHeadersRead keeps the body unbuffered, so large attachments
                             // are copied straight to disk.
-                            using (HttpResponseMessage response = await qz.mJyn2(_FilePath, HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                            using (HttpResponseMessage response = await qz.SendGetAsync(_FilePath, HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                             {
                                 if (response != null && response.IsSuccessStatusCode)
                                 {
