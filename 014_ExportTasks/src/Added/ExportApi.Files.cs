@@ -259,7 +259,7 @@ namespace ExportApi
         public ExportHooks GetHooks() => OwnerList?.GetHooks();
 
         /// <summary>Whether a number column shows as a percentage; 011's column model keeps no such flag.</summary>
-        public bool hXm86() => false;
+        public bool IsPercentage() => false;
     }
 
     public partial class ExportOptions

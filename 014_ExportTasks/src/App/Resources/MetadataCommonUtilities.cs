@@ -547,7 +547,7 @@ namespace App.Resources
                 // the number format comes only from the culture itself. An unknown culture name
                 // throws, and the catch below logs it.
                 System.Globalization.CultureInfo cultureInfo = new System.Globalization.CultureInfo(Field.GetOwnerList().GetWeb().GetLcidAsync().Result, false);
-                if (Field.hXm86())
+                if (Field.IsPercentage())
                 {
                     double result = 0.0;
                     int result2 = 0;
