@@ -100,12 +100,12 @@ namespace ExportTasks
                     // the empty string, so it still goes to Select.
                     if (RuleFilter != string.Empty)
                     {
-                        DataRow[] iFS3g = null;
-                        iFS3g = RuleTable.Select(RuleFilter);
+                        DataRow[] matchingRows = null;
+                        matchingRows = RuleTable.Select(RuleFilter);
                         // The table holds at most one row, so exactly one match means that row
                         // passed the filter. Zero matches, including when no row was added, count
                         // as NotSatisfied.
-                        if (iFS3g != null && iFS3g.Length == 1)
+                        if (matchingRows != null && matchingRows.Length == 1)
                         {
                             Result = SharePointListExporter.MetadataRuleValidationResult.Satisfied;
                         }
