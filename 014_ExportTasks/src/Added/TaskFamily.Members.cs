@@ -33,7 +33,7 @@ namespace ExportTasks
 
         private SharePointListExporter ti => ExportSession;
 
-        private SharePointListExporter.FileType y0wycZ { get => ExportFileType; set => ExportFileType = value; }
+        private SharePointListExporter.FileType ContentFileType { get => ExportFileType; set => ExportFileType = value; }
     }
 
     internal sealed partial class ItemExporter3

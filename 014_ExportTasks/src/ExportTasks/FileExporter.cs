@@ -212,14 +212,14 @@ namespace ExportTasks
                 System.Collections.Generic.IList<ExportApi.ExportVersion> versions = await this.tf.SLiTX();
                 // The file type is Binary when any versions exist and Ascii when there are none.
                 // HasChanges is then derived from this type.
-                this.y0wycZ = versions.Count > 0 ? SharePointListExporter.FileType.Binary : SharePointListExporter.FileType.Ascii;
+                this.ContentFileType = versions.Count > 0 ? SharePointListExporter.FileType.Binary : SharePointListExporter.FileType.Ascii;
                 
                 // When the version check declines, the item is only marked as not a first export;
                 // nothing is prepared or counted.
                 if(this.ShouldExportVersion())
                 {
                     this.UpdateVersionCache();
-                    this.HasChanges = (this.y0wycZ == SharePointListExporter.FileType.Ascii);
+                    this.HasChanges = (this.ContentFileType == SharePointListExporter.FileType.Ascii);
                     // Folders and attachments are prepared only when Content is included in the
                     // export type.
                     if (this.Settings.ExportType.HasFlag(ItemExporter6.ItemExportType.Content))
