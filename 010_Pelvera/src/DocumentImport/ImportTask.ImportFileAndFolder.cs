@@ -185,10 +185,10 @@ namespace DocumentImport
                                 try {
                                     // On SP2010 with dor set, the content type is applied through
                                     // xw and the folder is then updated; success reflects only the
-                                    // final D9k1V call.
+                                    // final SaveMetadata call.
                                     if (xw != null && xw.dor && QuotaController.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
                                         success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
-                                        success = targetSource.D9k1V();
+                                        success = targetSource.SaveMetadata();
                                     }
                                     else {
                                         success = targetSource.__n7bf6b133ee96f69c07841dbc(contentType.Id);
@@ -347,13 +347,13 @@ namespace DocumentImport
                                         }
                                     }
                                     // auy is called before the update only while ErrorMessage is
-                                    // empty. It is always called again after D9k1V, and
+                                    // empty. It is always called again after SaveMetadata, and
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
                                         xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
                                     }
-                                    targetSource.D9k1V();
+                                    targetSource.SaveMetadata();
                                     xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
                                     RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);

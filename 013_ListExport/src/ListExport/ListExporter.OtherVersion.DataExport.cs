@@ -790,7 +790,7 @@ namespace ListExport
                             currentField = string.Empty;
 
                             // Commits the row; counters and status are updated only after this.
-                            metadataWriter.D9k1V();
+                            metadataWriter.SaveMetadata();
 
                             resultIndex = 1;
 

@@ -664,7 +664,7 @@ namespace ListExport
                     xe.MetadataFileWriter.ButXn(modifiedDate, false);
 
                     // commit Metadata for the active row
-                    xe.MetadataFileWriter.D9k1V();
+                    xe.MetadataFileWriter.SaveMetadata();
 
                     // One specific status message is replaced by another once the metadata row has
                     // been written. Any other message is kept.

@@ -97,7 +97,7 @@ namespace ListExport
                 // Only trailing semicolons are removed, so "a;b;;" becomes "a;b" and "a;;b" keeps
                 // its inner pair.
                 metadataWriter.SetValue(trimmedLocationColumn, fileLocation.TrimEnd(';'));
-                // Everything from the excluded columns to the final D9k1V call runs only when
+                // Everything from the excluded columns to the final SaveMetadata call runs only when
                 // vf8GbZ is true. Otherwise only the fixed columns above are written.
                 if (metadataWriter.vf8GbZ ==
                     true)
@@ -364,7 +364,7 @@ namespace ListExport
                     }
 
                     // Called once per item, after every column value has been written.
-                    metadataWriter.D9k1V();
+                    metadataWriter.SaveMetadata();
                 }
             }
             catch (Exception ex)

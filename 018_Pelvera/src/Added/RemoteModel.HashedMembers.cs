@@ -84,7 +84,7 @@ namespace Pelvera.XPlica.Exporting
         public static int __n75d6f53eed260574c386292f(this SPFolder folder) => folder.ID;
 
         /// <summary>Saves the folder's metadata set so far; false when the server refused it.</summary>
-        public static bool D9k1V(this SPFolder folder)
+        public static bool SaveMetadata(this SPFolder folder)
         {
             string errorMessage = string.Empty;
             return folder.UpdateMetadata(ref errorMessage);

@@ -99,10 +99,10 @@ namespace ListUpdaterEngine {
                                 if (isLibrary)
                                 {
                                     file = item.__n0e1977c003de40bf4804af25();
-                                    // With VersionSuppressRequired, qu is called instead of D9k1V,
+                                    // With VersionSuppressRequired, qu is called instead of SaveMetadata,
                                     // so success stays true and the later steps still run. Without
-                                    // it but with UUlxKZ, D9k1V runs first and qu is called
-                                    // afterwards with true, even if D9k1V failed.
+                                    // it but with UUlxKZ, SaveMetadata runs first and qu is called
+                                    // afterwards with true, even if SaveMetadata failed.
                                     if (this.fl.FileOptions.VersionSuppressRequired == true)
                                     {
                                         this.fs.qu(file, this.fl.FileOptions.VersionSuppressRequired);
@@ -111,12 +111,12 @@ namespace ListUpdaterEngine {
                                     {
                                         if (this.UUlxKZ == true)
                                         {
-                                            success = file.D9k1V();
+                                            success = file.SaveMetadata();
                                             this.fs.qu(file, true);
                                         }
                                         else
                                         {
-                                            success = file.D9k1V();
+                                            success = file.SaveMetadata();
                                         }
                                     }
                                     // When ix reports a change, the file is fetched again so that
@@ -134,10 +134,10 @@ namespace ListUpdaterEngine {
                                 }
                                 else
                                 {
-                                    // List items follow the same order of D9k1V then ix, but ix's
-                                    // result is ignored here. jt runs whether or not D9k1V
+                                    // List items follow the same order of SaveMetadata then ix, but ix's
+                                    // result is ignored here. jt runs whether or not SaveMetadata
                                     // succeeded.
-                                    success = item.D9k1V();
+                                    success = item.SaveMetadata();
                                     if (success == true)
                                     {
                                         this.ix(item, this.B7msN);
@@ -162,7 +162,7 @@ namespace ListUpdaterEngine {
                         {
                             // The counters are settled in finally so they run on both the normal
                             // and the exception path. An empty message is not appended to ResultRemarks,
-                            // so a plain false from D9k1V leaves ResultRemarks unchanged.
+                            // so a plain false from SaveMetadata leaves ResultRemarks unchanged.
                             if (success == true)
                             {
                                 this.hk++;

@@ -954,7 +954,7 @@ namespace ListUpdaterEngine
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", "Loading list item form failed.", einsp.Message);
                 }
 
-                _retValue = colItem.D9k1V();
+                _retValue = colItem.SaveMetadata();
                 _UpdateSuccessMsg = colItem.__nb51a80b70327edd44be69cbd().ToString();
                 _exceptionMsg = colItem.__naca6d4e37debfe7d592652fd().ToString();
             }
@@ -1035,7 +1035,7 @@ namespace ListUpdaterEngine
                     libraryItem = GetMetadataUpdateDetails(File);
 
                     // Nothing is routed when no suppression, no forced version and no update type
-                    // are needed; the plain D9k1V save runs instead.
+                    // are needed; the plain SaveMetadata save runs instead.
                     if (_MdRule.FileOptions.VersionSuppressRequired || _forceVersionUpdate || libraryItem.UpdateType != Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPMetadataUpdateType.UpdateNone)
                     {
                         if (_UpdatedRecently && _supportSPO)
@@ -1056,13 +1056,13 @@ namespace ListUpdaterEngine
                         else
                         {
                             File.__na2bc2485fffbcc9eb8b7db2d(_MdRule.FileOptions.VersionSuppressRequired);
-                            _retValue = File.D9k1V();
+                            _retValue = File.SaveMetadata();
                             File.JKN0x();
                         }
                     }
                     else
                     {
-                        _retValue = File.D9k1V();
+                        _retValue = File.SaveMetadata();
                     }
                 }
                 else if (_UpdatedRecently)
@@ -1073,11 +1073,11 @@ namespace ListUpdaterEngine
                     }
                     else if (_forceVersionUpdate)
                     {
-                        // Records the check result before D9k1V so that the status is reset only
+                        // Records the check result before SaveMetadata so that the status is reset only
                         // when the check was false before the save.
                         bool errorMessages = !File.__ncaf97de34d89f8a7e0b0c006();
 
-                        _retValue = File.D9k1V();
+                        _retValue = File.SaveMetadata();
 
                         if (errorMessages)
                         {
@@ -1088,7 +1088,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        _retValue = File.D9k1V();
+                        _retValue = File.SaveMetadata();
                     }
 
                     File.ResetStatus();
@@ -1103,7 +1103,7 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    _retValue = File.D9k1V();
+                    _retValue = File.SaveMetadata();
                 }
 
                 // The status is reset and the success text is read again on every path, which

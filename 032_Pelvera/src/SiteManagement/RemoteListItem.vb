@@ -1284,7 +1284,7 @@ Namespace SiteManagement
         End Function
 
         Public Function SendCheckRequest() As Boolean
-            ' The existence check sends the leaf name in three fields and returns whatever D9k1V
+            ' The existence check sends the leaf name in three fields and returns whatever SaveMetadata
             ' reports.
             Dim node As New ItemNode(Me.LeafName, Me.FullPath, Me.ParentItem, Me.ListContext)
             node.cap(ResourceStrings.enl(), Me.LeafName)
@@ -1305,7 +1305,7 @@ Namespace SiteManagement
                     End If
                 Next
             End If
-            Return node.D9k1V()
+            Return node.SaveMetadata()
         End Function
 
         Public Function CreateRequest() As ItemNode

@@ -831,10 +831,10 @@ namespace App.Importing
 					}
 					try
 					{
-						// D9k1V reports its message through the ref argument. That message is
+						// SaveMetadata reports its message through the ref argument. That message is
 						// logged as the category when the call returns false, which gives priority
 						// -7.
-						if (lstObj.D9k1V(ref clearMsg))
+						if (lstObj.SaveMetadata(ref clearMsg))
 						{
 							jg(identity, lstObj, fbrTblRow);
 							CountFailedItem(count, identity.__na125081a0ea7a5c88b26f709(), false);

@@ -859,7 +859,7 @@ namespace Pelvera.SPListX.Exporting
                             // dr holds the current column name for error reporting, so it is
                             // cleared when the row is done.
                             dr = "";
-                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.SaveMetadata();
                             ResultNumber = 1;
                             fb++;
                             ec = b.ar.abv();

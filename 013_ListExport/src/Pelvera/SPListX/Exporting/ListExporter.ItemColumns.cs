@@ -750,7 +750,7 @@ namespace Pelvera.SPListX.Exporting
 								}
 							}
 							km = "";
-							MetadataFileWriter.D9k1V();
+							MetadataFileWriter.SaveMetadata();
 							ResultNumber = 1;
 							lw++;
 							if (!string.IsNullOrEmpty(errorNotes.ToString()))

@@ -246,7 +246,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                     }
 
-                    MetadataFileWriter.D9k1V();
+                    MetadataFileWriter.SaveMetadata();
                 }
             }
             catch (System.Exception exc)

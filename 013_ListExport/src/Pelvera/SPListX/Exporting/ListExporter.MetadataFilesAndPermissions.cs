@@ -803,7 +803,7 @@ namespace Pelvera.SPListX.Exporting
                             // The values must be set before the row is committed by these two
                             // calls. The fields are cleared only after the commit.
                             MetadataFileWriter.__na6d1418037554e03621158fd();
-                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
                             MetadataFileWriter.SetValue(E9JvAZ, "");
                         }
@@ -832,7 +832,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                             }
                             MetadataFileWriter.__na6d1418037554e03621158fd();
-                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.SaveMetadata();
                             MetadataFileWriter.SetValue(id, "");
                             MetadataFileWriter.SetValue(E9JvAZ, "");
                         }

@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
 					st.MetadataFileWriter.__na6d1418037554e03621158fd();
 					st.MetadataFileWriter.ButXn(strParam1);
 					st.MetadataFileWriter.ButXn(strParam2);
-					st.MetadataFileWriter.D9k1V();
+					st.MetadataFileWriter.SaveMetadata();
 					// Only the status from aeu is replaced by aev; any other status set earlier is
 					// kept.
 					if (st.kx.Equals(bg.aeu()))

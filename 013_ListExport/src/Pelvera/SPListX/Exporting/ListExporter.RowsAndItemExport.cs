@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
                            this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
-                   this.MetadataFileWriter.D9k1V();
+                   this.MetadataFileWriter.SaveMetadata();
                    // gf and E9JvAZ are cleared after the row so later rows written through MetadataFileWriter
                    // do not carry this row's permission text. ge and gg are overwritten by the
                    // next row instead.
@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
                            this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
-                   this.MetadataFileWriter.D9k1V();
+                   this.MetadataFileWriter.SaveMetadata();
                    this.MetadataFileWriter.SetValue(this.gf, "");
                    this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
 

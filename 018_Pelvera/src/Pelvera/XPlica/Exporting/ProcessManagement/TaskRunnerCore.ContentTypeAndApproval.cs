@@ -99,7 +99,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				{
 					try
 					{
-						isUpdated = targetFolder.D9k1V();
+						isUpdated = targetFolder.SaveMetadata();
 					}
 					catch (Exception ex)
 					{

@@ -425,7 +425,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.adg(), s8MOg.p.afc(), ex.Message);
                 }
-                succeeded = file.D9k1V();
+                succeeded = file.SaveMetadata();
 
                 itemStatus = file.__nb51a80b70327edd44be69cbd().ToString();
                 itemVersion = file.__naca6d4e37debfe7d592652fd().ToString();
@@ -474,7 +474,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <summary>
         /// Writes a list item. SharePoint12 targets go through lj and the update details; other
         /// versions use the remote service when it is reachable. Any other case falls back to
-        /// D9k1V. Failure sets status -800 and adds the error to the existing message without
+        /// SaveMetadata. Failure sets status -800 and adds the error to the existing message without
         /// replacing it.
         /// </summary>
         private bool ky(r61hVZ.__n5b65c8d2f999be42dfda165b listItem, out string itemStatus, out string itemVersion)
@@ -512,12 +512,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         else
                         {
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                         }
                     }
                     else
                     {
-                        succeeded = listItem.D9k1V();
+                        succeeded = listItem.SaveMetadata();
                     }
                 }
                 else if (IsRomWSAccessible)
@@ -534,10 +534,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             if (UUlxKZ)
                             {
-                                // isNew is read before D9k1V so that it describes the item before
+                                // isNew is read before SaveMetadata so that it describes the item before
                                 // it is saved.
                                 bool isNew = !listItem.__ncaf97de34d89f8a7e0b0c006();
-                                succeeded = listItem.D9k1V();
+                                succeeded = listItem.SaveMetadata();
 
                                 if (isNew)
                                 {
@@ -549,7 +549,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                             else
                             {
-                                succeeded = listItem.D9k1V();
+                                succeeded = listItem.SaveMetadata();
                             }
                         }
                     }
@@ -558,7 +558,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         if (UUlxKZ)
                         {
                             bool isNew = !listItem.__ncaf97de34d89f8a7e0b0c006();
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
 
                             if (isNew)
                             {
@@ -568,7 +568,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         else
                         {
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                         }
                     }
 
@@ -587,7 +587,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 else
                 {
-                    succeeded = listItem.D9k1V();
+                    succeeded = listItem.SaveMetadata();
                 }
 
                 listItem.ResetStatus();
@@ -646,20 +646,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         if (UUlxKZ)
                         {
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                             dz.UpdateListItemByID(listItem, _versionSuppressRequired);
                         }
                         else
                         {
                             listItem.__n99d790ba6c131d657552087c(s8MOg.p.Һ());
-                            succeeded = listItem.D9k1V();
+                            succeeded = listItem.SaveMetadata();
                         }
 
                     }
                 }
                 else
                 {
-                    succeeded = listItem.D9k1V();
+                    succeeded = listItem.SaveMetadata();
                 }
 
                 // The result of lm is ignored here, unlike in ky.
