@@ -29,7 +29,7 @@ namespace ExportTasks
 
     internal sealed partial class FileExporter
     {
-        private ExportApi.ExportFile tf => ExportItem;
+        private ExportApi.ExportFile ExportedFile => ExportItem;
 
         private SharePointListExporter ti => ExportSession;
 

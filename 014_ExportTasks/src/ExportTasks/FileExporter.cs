@@ -31,8 +31,8 @@ namespace ExportTasks
 
             try
             {
-                this.CurrentItemName = this.tf.BYp5WZ();
-                System.Guid folderWebId = await this.tf.GetUniqueIdAsync();
+                this.CurrentItemName = this.ExportedFile.BYp5WZ();
+                System.Guid folderWebId = await this.ExportedFile.GetUniqueIdAsync();
                 this.LogGuid = folderWebId;
             
                 // A missing name is normalised to empty and logged as a warning; it does not stop
@@ -45,7 +45,7 @@ namespace ExportTasks
                         this.LogGuid, 
                         App.Resources.StringTable.ReadText312(), 
                         App.Resources.StringTable.ReadText332(), 
-                        new string[] { App.Resources.StringTable.ReadText333(), this.tf.__n75d6f53eed260574c386292f(), await this.tf.GetServerRelativePath() }
+                        new string[] { App.Resources.StringTable.ReadText333(), this.ExportedFile.__n75d6f53eed260574c386292f(), await this.ExportedFile.GetServerRelativePath() }
                     );
                 }
                 
@@ -53,7 +53,7 @@ namespace ExportTasks
                 // derived from the folder URL.
                 this.ResultInfo.ResultNumber = 1;
                 this.Destination = this.SourceKey;
-                string folderId = await this.tf.GetServerRelativePath();
+                string folderId = await this.ExportedFile.GetServerRelativePath();
                 this.FileKey = Converters.TextConverter.BuildKey(folderId);
                 // An empty key is recorded as a failure and counted in failedCount, but initialisation
                 // continues and the remaining fields are still filled.
@@ -64,10 +64,10 @@ namespace ExportTasks
                     System.Threading.Interlocked.Increment(ref this.ti.crz.ErrorCount);
                 }
                 
-                System.Uri siteUri = new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863());
-                string folderUrl = await this.tf.GetServerRelativePath();
+                System.Uri siteUri = new System.Uri(this.ExportedFile.GetList().GetWeb().__n35486bd99d56c30be7b46863());
+                string folderUrl = await this.ExportedFile.GetServerRelativePath();
                 this.SourceAddress = Converters.TextConverter.BuildKey(siteUri, folderUrl);
-                this.Author = ExportApi.ExportFile.ParseVersionLabel(this.tf.GetUIVersionString()).ToString();
+                this.Author = ExportApi.ExportFile.ParseVersionLabel(this.ExportedFile.GetUIVersionString()).ToString();
                 System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.ItemCount);
                 System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ItemTotal);
             }
@@ -90,7 +90,7 @@ namespace ExportTasks
 
             // A missing URL marks the item as failed but does not stop the checks. The rules below
             // still run, and true can still be returned.
-            if(string.IsNullOrEmpty(await this.tf.GetServerRelativePath()))
+            if(string.IsNullOrEmpty(await this.ExportedFile.GetServerRelativePath()))
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
@@ -116,13 +116,13 @@ namespace ExportTasks
                     // parent's path. Its comparison form depends on the item type below: folders
                     // compare a decoded absolute URL against ObjectUrl, other items compare against
                     // the parent's own path.
-                    string relativeWebUrl = await this.tf.GetServerRelativePath();
+                    string relativeWebUrl = await this.ExportedFile.GetServerRelativePath();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     if (this.Settings.CurrentItem.TargetKind == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
                         // that escaped characters match the stored ObjectUrl value.
-                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.tf.GetList().GetWeb().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
+                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.ExportedFile.GetList().GetWeb().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
                         // Only the one selected top-level folder passes. Any other folder is
                         // counted as skipped and is not exported.
                         if (this.Settings.CurrentItem.ObjectUrl != relativeWebUrl)
@@ -138,7 +138,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        if((await this.tf.GetList().GetServerRelativePath()) != relativeWebUrl)
+                        if((await this.ExportedFile.GetList().GetServerRelativePath()) != relativeWebUrl)
                         {
                             this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
@@ -151,7 +151,7 @@ namespace ExportTasks
 
                 if (ExportTasks.SharePointListExporter.TaskSettings.FolderMetadataRules.Count > 0)
                 {
-                    string relativeWebUrl = await this.tf.GetServerRelativePath();
+                    string relativeWebUrl = await this.ExportedFile.GetServerRelativePath();
                     relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     // An item whose relative URL appears in ExtraColumnsList is excluded without
                     // any status or counter change.
@@ -165,7 +165,7 @@ namespace ExportTasks
                 {
                     ItemMetadataRule itemRule = new ItemMetadataRule
                     (
-                        this.tf, 
+                        this.ExportedFile, 
                         this.StatisticsData, 
                         this.ti, 
                         this.Settings.RuleExporterProperty.KlmznZ
@@ -209,7 +209,7 @@ namespace ExportTasks
             {
                 ExportApi.ExportHooks.AwaitThrottling();
                 
-                System.Collections.Generic.IList<ExportApi.ExportVersion> versions = await this.tf.SLiTX();
+                System.Collections.Generic.IList<ExportApi.ExportVersion> versions = await this.ExportedFile.SLiTX();
                 // The file type is Binary when any versions exist and Ascii when there are none.
                 // HasChanges is then derived from this type.
                 this.ContentFileType = versions.Count > 0 ? SharePointListExporter.FileType.Binary : SharePointListExporter.FileType.Ascii;
@@ -269,8 +269,8 @@ namespace ExportTasks
                     )
                 );
 
-                string rootWeb = await this.tf.GetServerRelativePath();
-                string parentWeb = await this.tf.GetList().GetServerRelativePath();
+                string rootWeb = await this.ExportedFile.GetServerRelativePath();
+                string parentWeb = await this.ExportedFile.GetList().GetServerRelativePath();
                 
                 // Both URLs are required because the folder path is derived from their difference.
                 // A blank one fails the item before any directory is created.
@@ -352,7 +352,7 @@ namespace ExportTasks
                 // lookup.
                 if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.ags))
                 {
-                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), System.Convert.ToInt64(this.tf.__n75d6f53eed260574c386292f()));
+                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), System.Convert.ToInt64(this.ExportedFile.__n75d6f53eed260574c386292f()));
                     columnDirectory = webDirectory;
                 }
 
@@ -412,7 +412,7 @@ namespace ExportTasks
                 // The folders are created only when HasAttachments() is true. The item folder must exist
                 // before the attachment subfolder is created under it. Destination is cleared
                 // otherwise so no stale path is reported.
-                if (this.tf.HasAttachments())
+                if (this.ExportedFile.HasAttachments())
                 {
                     FileSystem.LongPathFile2.CreateDirectory(this.exportFolder);
                     this.Settings.HasPendingWork = true;
@@ -481,7 +481,7 @@ namespace ExportTasks
                     FileSystem.LongPathFile2.CreateDirectory(System.IO.Path.Combine(this.exportFolder, this.SessionGuid.ToString()));
                 }
                 
-                System.Collections.Generic.IList<ExportApi.ExportAttachment> attachments = await this.tf.__nfc0d25438ea2676ecba47270();
+                System.Collections.Generic.IList<ExportApi.ExportAttachment> attachments = await this.ExportedFile.__nfc0d25438ea2676ecba47270();
 
                 // The expected-download counter is raised by the whole batch up front, before any
                 // download starts.
@@ -492,7 +492,7 @@ namespace ExportTasks
                 foreach(ExportApi.ExportAttachment attachment in attachments)
                 {
                     this.HasVersions = true;
-                    AttachmentDownloader downloader = new AttachmentDownloader(attachment, this.tf, this, this.exportFolder);
+                    AttachmentDownloader downloader = new AttachmentDownloader(attachment, this.ExportedFile, this, this.exportFolder);
                     await downloader.DownloadAsync();
                 }
             }
