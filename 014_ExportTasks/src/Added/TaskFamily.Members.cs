@@ -31,7 +31,7 @@ namespace ExportTasks
     {
         private ExportApi.ExportFile ExportedFile => ExportItem;
 
-        private SharePointListExporter ti => ExportSession;
+        private SharePointListExporter ListEngine => ExportSession;
 
         private SharePointListExporter.FileType ContentFileType { get => ExportFileType; set => ExportFileType = value; }
     }

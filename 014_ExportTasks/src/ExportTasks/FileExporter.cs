@@ -24,7 +24,7 @@ namespace ExportTasks
         {
             // csg set to false disables this task. Every step then returns early without touching
             // status or counters.
-            if(!this.ti.csg)
+            if(!this.ListEngine.csg)
             {
                 return;
             }
@@ -61,7 +61,7 @@ namespace ExportTasks
                 {
                     this.ResultInfo.ResultNumber = -1;
                     this.RecordData.ResultNumber = -1;
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.ErrorCount);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.ErrorCount);
                 }
                 
                 System.Uri siteUri = new System.Uri(this.ExportedFile.GetList().GetWeb().__n35486bd99d56c30be7b46863());
@@ -83,7 +83,7 @@ namespace ExportTasks
         
         protected override async System.Threading.Tasks.Task<bool> CanExportAsync()
         {
-            if(!this.ti.csg)
+            if(!this.ListEngine.csg)
             {
                 return false;
             }
@@ -106,7 +106,7 @@ namespace ExportTasks
                 {
                     this.ResultInfo.ResultNumber = 0;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
                     System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                     return false;
                 }
@@ -129,7 +129,7 @@ namespace ExportTasks
                         {
                             this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                            System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
                             
                             // Unlike the other skip branches, this one does not increment
                             // ItemDataRecord.SkippedCount.
@@ -142,7 +142,7 @@ namespace ExportTasks
                         {
                             this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                            System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
                             System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                             return false;
                         }
@@ -167,7 +167,7 @@ namespace ExportTasks
                     (
                         this.ExportedFile, 
                         this.StatisticsData, 
-                        this.ti, 
+                        this.ListEngine, 
                         this.Settings.RuleExporterProperty.KlmznZ
                     );
                     
@@ -184,7 +184,7 @@ namespace ExportTasks
                         this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
                         this.RecordData.ResultNumber = 0;
                         
-                        System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                        System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
                         System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                         
                         return false;
@@ -227,8 +227,8 @@ namespace ExportTasks
                         await PrepareAsync();
                     }
                     
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.CompletedTally);
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.ProcessedTally);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.CompletedTally);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.ProcessedTally);
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText279();
                 }
                 else
@@ -249,7 +249,7 @@ namespace ExportTasks
         
         protected override async System.Threading.Tasks.Task PrepareAsync()
         {
-            if(!this.ti.csg)
+            if(!this.ListEngine.csg)
             {
                 return;
             }
@@ -469,7 +469,7 @@ namespace ExportTasks
         {
             try
             {
-                if(!this.ti.csg)
+                if(!this.ListEngine.csg)
                 {
                     return;
                 }
@@ -485,7 +485,7 @@ namespace ExportTasks
 
                 // The expected-download counter is raised by the whole batch up front, before any
                 // download starts.
-                System.Threading.Interlocked.Add(ref this.ti.ExpectedStatistics.QueuedTally, attachments.Count);
+                System.Threading.Interlocked.Add(ref this.ListEngine.ExpectedStatistics.QueuedTally, attachments.Count);
                 
                 // Downloads run one after another. An exception in any one ends the loop, so the
                 // remaining attachments are not downloaded, and the item is marked failed.
