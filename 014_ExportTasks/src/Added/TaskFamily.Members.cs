@@ -75,7 +75,7 @@ namespace ExportTasks
     /// <summary>The file name rules under the names the file tasks call them by.</summary>
     internal partial class FileNameBuilder
     {
-        internal string abg(string fileName, string fileUrl, string createdBy, string modifiedBy, string versionLabel) => BuildAlternateFileName(fileName, fileUrl, createdBy, modifiedBy, versionLabel);
+        internal string MaskFileName(string fileName, string fileUrl, string createdBy, string modifiedBy, string versionLabel) => BuildAlternateFileName(fileName, fileUrl, createdBy, modifiedBy, versionLabel);
 
         internal string GetMaskedFileName(string fileName, string fileUrl, string createdBy, string modifiedBy, string versionLabel) => BuildAlternateFileName(fileName, fileUrl, createdBy, modifiedBy, versionLabel);
 

@@ -166,7 +166,7 @@ namespace ExportTasks
 
                     string libraryTitle = currentUserProperties?.Title ?? string.Empty;
 
-                    string maskedFilePath = _SubTask.Context.abg(localFilePath, serverRelativePath, siteName, libraryTitle, qy.GetUIVersionString());
+                    string maskedFilePath = _SubTask.Context.MaskFileName(localFilePath, serverRelativePath, siteName, libraryTitle, qy.GetUIVersionString());
                     localFilePath = _SubTask.Context.BuildUniqueFilePath(localFilePath, _DestinationFolder, maskedFilePath);
 
                     currentUserInfo = null;
