@@ -85,7 +85,7 @@ namespace ExportTasks
 
         internal string GetMaskedEntryName(System.Collections.Generic.List<string> existingNames, string fileUrl, string createdBy, string modifiedBy, string versionLabel, string fileName) => BuildUniqueAlternateName(existingNames, fileUrl, createdBy, modifiedBy, versionLabel, fileName);
 
-        internal bool DBoPj(string filePath) => ReleaseReservedPath(filePath);
+        internal bool ReleasePath(string filePath) => ReleaseReservedPath(filePath);
 
         internal bool MatchesFileMask(string filePath) => ReleaseReservedPath(filePath);
 

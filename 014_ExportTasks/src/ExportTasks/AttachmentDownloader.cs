@@ -292,7 +292,7 @@ namespace ExportTasks
                 {
                     // With masking on, an existing file the context check refuses is not written;
                     // the item is failed before any stream is opened.
-                    if (SharePointListExporter.TaskSettings.FileOptions.FileMaskingOption && !_SubTask.Context.DBoPj(_LocalFilePath))
+                    if (SharePointListExporter.TaskSettings.FileOptions.FileMaskingOption && !_SubTask.Context.ReleasePath(_LocalFilePath))
                     {
                         _HyperActionRow.Revision = -1;
                         _SubTask.ItemResult.Revision = -1;
