@@ -89,7 +89,7 @@ namespace ExportTasks
 
         internal bool MatchesFileMask(string filePath) => ReleaseReservedPath(filePath);
 
-        internal string abh(string fileName) => BuildMetadataFileName(fileName);
+        internal string MetadataFileNameOf(string fileName) => BuildMetadataFileName(fileName);
 
         internal string GetVersionFolder(string versionLabel) => GetVersionFolderName(versionLabel);
 

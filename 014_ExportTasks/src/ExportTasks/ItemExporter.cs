@@ -707,7 +707,7 @@ namespace ExportTasks
 		{
 			try
 			{
-				string itemName = this.exportTask.Context.abh(this.exportTask.ItemName);
+				string itemName = this.exportTask.Context.MetadataFileNameOf(this.exportTask.ItemName);
 				this.metadataFilePath = System.IO.Path.Combine(this.metadataPath, SharePointListExporter.SanitizeFileName(itemName)) + metadataWriter.cpy;
 
 				if (SharePointListExporter.TaskSettings.Metadata.AppendMetadataFile && LongPathFile.FileExists(this.metadataFilePath))
