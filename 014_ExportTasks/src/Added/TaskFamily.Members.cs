@@ -101,7 +101,7 @@ namespace ExportTasks
     internal partial class ExportWorker
     {
         /// <summary>The version being exported.</summary>
-        private readonly ExportApi.ExportVersion zp;
+        private readonly ExportApi.ExportVersion currentVersion;
 
         /// <summary>The file it belongs to.</summary>
         private readonly ExportApi.ExportFile zo;

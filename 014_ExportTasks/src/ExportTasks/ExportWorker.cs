@@ -36,9 +36,9 @@ namespace ExportTasks
         /// </summary>
         internal ExportWorker(ExportVersion item, ExportTaskBase exportTask)
         {
-            zp = item;
+            currentVersion = item;
             task = exportTask;
-            zo = zp.GetContainingFile();
+            zo = currentVersion.GetContainingFile();
             statistics = task.Statistics;
         }
 
@@ -51,11 +51,11 @@ namespace ExportTasks
                     // Byte and item totals are added before any version filter runs, so they count
                     // every version looked at, including ones skipped later. Interlocked is used
                     // because these counters live on shared task and session objects.
-                    fileStatistics.ByteCount = zp.__naca6d4e37debfe7d592652fd();
+                    fileStatistics.ByteCount = currentVersion.__naca6d4e37debfe7d592652fd();
                     Interlocked.Add(ref task.ExportSettings.ItemDataRecord.TotalSize, fileStatistics.ByteCount);
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
-                    sourceUrl = zp.GetVersionUrl();
+                    sourceUrl = currentVersion.GetVersionUrl();
                     string webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                     string itemPath = await zo.GetServerRelativePath();
                     // Without an item path the version is marked failed and the method returns
@@ -77,7 +77,7 @@ namespace ExportTasks
                     // sets. For non-library lists it stays empty.
                     if (IsVersionSelected())
                     {
-                        task.VersionMap.Add(zp.__n75d6f53eed260574c386292f().ToString(), zp.GetVersionLabel());
+                        task.VersionMap.Add(currentVersion.__n75d6f53eed260574c386292f().ToString(), currentVersion.GetVersionLabel());
                         if (SharePointListExporter.TaskSettings.FileOptions.ExportPhysicalFile)
                         {
                             if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
@@ -137,11 +137,11 @@ namespace ExportTasks
                         }
                         // Equal and lower versions are both rejected, so a version already
                         // exported is never exported again.
-                        if (zp.__n75d6f53eed260574c386292f() < result)
+                        if (currentVersion.__n75d6f53eed260574c386292f() < result)
                         {
                             return false;
                         }
-                        if (zp.__n75d6f53eed260574c386292f() == result)
+                        if (currentVersion.__n75d6f53eed260574c386292f() == result)
                         {
                             return false;
                         }
@@ -152,7 +152,7 @@ namespace ExportTasks
                     return true;
                 else if (SharePointListExporter.TaskSettings.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.RangeBasedOnMajorVersion)
                 {
-                    double version = Convert.ToDouble(zp.__n75d6f53eed260574c386292f());
+                    double version = Convert.ToDouble(currentVersion.__n75d6f53eed260574c386292f());
                     double startValue = 0.0;
                     double endValue = 0.0;
                     // Both bounds must be non-blank to take effect. If either is blank, the range
@@ -178,7 +178,7 @@ namespace ExportTasks
                 }
                 else if (SharePointListExporter.TaskSettings.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.RangeBasedOnModifiedDate)
                 {
-                    bool inRange = task.IsWithinDateRange(SharePointListExporter.TaskSettings.FileOptions.VersionStartDate, SharePointListExporter.TaskSettings.FileOptions.VersionEndDate, zp.GetCreated());
+                    bool inRange = task.IsWithinDateRange(SharePointListExporter.TaskSettings.FileOptions.VersionStartDate, SharePointListExporter.TaskSettings.FileOptions.VersionEndDate, currentVersion.GetCreated());
                     if (!inRange)
                     {
                         fileStatistics.Name = StringTable.ReadTextAt33792Length84();
@@ -189,7 +189,7 @@ namespace ExportTasks
                 {
                     // Only versions that are exact multiples of 512 pass. For example, 1024 passes
                     // and 1025 does not.
-                    if (zp.__n75d6f53eed260574c386292f() % 512.0 == 0.0)
+                    if (currentVersion.__n75d6f53eed260574c386292f() % 512.0 == 0.0)
                     {
                         return true;
                     }
@@ -213,12 +213,12 @@ namespace ExportTasks
             try
             {
                 string itemPath = await zo.GetServerRelativePath();
-                string versionFolder = task.Context.GetVersionFolderName(zp.GetVersionLabel());
+                string versionFolder = task.Context.GetVersionFolderName(currentVersion.GetVersionLabel());
                 bool useVersionFileName = false;
                 string versionFileName = string.Empty;
                 if (SharePointListExporter.TaskSettings.FileOptions.VersionFileOption)
                 {
-                    versionFileName = task.Context.GetCustomVersionFileName(task.ItemName, zp.GetVersionLabel());
+                    versionFileName = task.Context.GetCustomVersionFileName(task.ItemName, currentVersion.GetVersionLabel());
                     useVersionFileName = true;
                 }
                 string destinationFolder = string.Empty;
@@ -399,8 +399,8 @@ namespace ExportTasks
                         {
                             Interlocked.Increment(ref task.Session.crz.AttemptTally);
                             Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.RowCount);
-                            Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, zp.__naca6d4e37debfe7d592652fd());
-                            Interlocked.Add(ref task.Session.crz.TotalByteCount, zp.__naca6d4e37debfe7d592652fd());
+                            Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, currentVersion.__naca6d4e37debfe7d592652fd());
+                            Interlocked.Add(ref task.Session.crz.TotalByteCount, currentVersion.__naca6d4e37debfe7d592652fd());
                             fileStatistics.Author = targetPath;
                             task.HasVersions = true;
                             if (!task.Session.csg)
@@ -410,13 +410,13 @@ namespace ExportTasks
                             // When the item supports the direct copy, that is tried first. The RPC
                             // write through WriteContentAsync is the fallback when it returns
                             // false.
-                            if (zp.SupportsFeature(ExportVersion.FeatureSupported.Set))
+                            if (currentVersion.SupportsFeature(ExportVersion.FeatureSupported.Set))
                             {
-                                if (!await zp.CopyContentToAsync(stream))
+                                if (!await currentVersion.CopyContentToAsync(stream))
                                 {
                                     if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                     }
                                     else
                                     {
@@ -430,7 +430,7 @@ namespace ExportTasks
                             {
                                 if (await WriteContentAsync(stream))
                                 {
-                                    DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
+                                    DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                 }
                                 else
                                 {
@@ -444,13 +444,13 @@ namespace ExportTasks
                                 // ResponseHeadersRead lets the body stream to disk without being
                                 // buffered in memory. A null or unsuccessful response falls back
                                 // to RPC.
-                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().SendGetAsync(zp.GetVersionUrl(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().SendGetAsync(currentVersion.GetVersionUrl(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                                 {
                                     if (httpResponseMessage == null)
                                     {
                                         if (await WriteContentAsync(stream))
                                         {
-                                            DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
+                                            DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                         }
                                         else
                                         {
@@ -465,7 +465,7 @@ namespace ExportTasks
                                     }
                                     else if (await WriteContentAsync(stream))
                                     {
-                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), zp.GetVersionUrl() });
+                                        DiagnosticLogger.GetActiveLogWriter().WriteLine(task.LogId, StringTable.ReadText256(), StringTable.ReadText266(), new string[2] { StringTable.ReadText267(), currentVersion.GetVersionUrl() });
                                     }
                                     else
                                     {
@@ -481,7 +481,7 @@ namespace ExportTasks
                         {
                             DiagnosticLogger.GetActiveLogWriter().WriteError(task.LogId, StringTable.ReadText256(), StringTable.ReadText269(), new string[3]
                             {
-                                zp.GetVersionUrl(),
+                                currentVersion.GetVersionUrl(),
                                 StringTable.ReadText270(),
                                 ex.Message
                             });
@@ -513,7 +513,7 @@ namespace ExportTasks
                             }
                         }
                         // The same timestamp is passed for both date arguments.
-                        ItemExporter3.RetainFileDates(targetPath, task.LocaleId, zp.GetCreated(), zp.GetCreated(), task.LogId);
+                        ItemExporter3.RetainFileDates(targetPath, task.LocaleId, currentVersion.GetCreated(), currentVersion.GetCreated(), task.LogId);
                     }
                 }
             }
@@ -552,7 +552,7 @@ namespace ExportTasks
             {
                 webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 itemPath = await zo.GetServerRelativePath();
-                string version = zp.GetVersionLabel();
+                string version = currentVersion.GetVersionLabel();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
                 written = zo.GetHooks().DownloadWebFile(webUrl, relativeUrl, true, version, stream);
             }
@@ -652,7 +652,7 @@ namespace ExportTasks
                     {
                         List<string> writtenEntries = task.ZipWriter.WrittenEntries;
                         string itemPath = await zo.GetServerRelativePath();
-                        fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.GetVersionLabel(), ZipArchiveWriter.NormalizeEntryName(entryName));
+                        fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, currentVersion.GetVersionLabel(), ZipArchiveWriter.NormalizeEntryName(entryName));
                         fileName = fileName.Trim();
                         // The zipped alternate name takes its extension from the server file name,
                         // not from entryName.
@@ -660,7 +660,7 @@ namespace ExportTasks
                     }
                     else
                     {
-                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, zp.GetVersionLabel());
+                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, currentVersion.GetVersionLabel());
                         targetPath = task.Context.GetUniqueFilePath(targetPath, folder, alternateName);
                     }
                 }
@@ -679,7 +679,7 @@ namespace ExportTasks
                 // The row lookup uses the item id and the escaped source URL. Zero matches inserts
                 // a new row; otherwise the row is updated. Both commands bind the same six
                 // parameters.
-                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + zp.GetVersionUrl() + StringTable.ReadText249()));
+                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + currentVersion.GetVersionUrl() + StringTable.ReadText249()));
                 int count = 0;
                 int matches = await task.Session.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), delegate
                 {
@@ -690,13 +690,13 @@ namespace ExportTasks
                     string cmdText = string.Format(StringTable.ReadText250(), StringTable.з());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.GetVersionUrl());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
                     // The version is stored as its ToString form. IsVersionSelected parses it back
                     // with double.TryParse.
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), zp.__n75d6f53eed260574c386292f().ToString());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.__n75d6f53eed260574c386292f().ToString());
                     await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
                     await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
@@ -705,11 +705,11 @@ namespace ExportTasks
                     string cmdText = string.Format(StringTable.ReadText255());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.GetVersionUrl());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), zp.__n75d6f53eed260574c386292f().ToString());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.__n75d6f53eed260574c386292f().ToString());
                     await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
                     await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
@@ -730,21 +730,21 @@ namespace ExportTasks
             {
                 ExportedFileInfo folderEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.GetVersionLabel(),
+                    LocalPath = currentVersion.GetVersionLabel(),
                     ServerUrl = StringTable.ReadText352(),
                     FolderName = HttpUtility.UrlDecode(itemUrl.Substring(0, itemUrl.LastIndexOf('/')))
                 };
                 task.ActionItems.Add(folderEntry);
                 ExportedFileInfo urlEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.GetVersionLabel(),
+                    LocalPath = currentVersion.GetVersionLabel(),
                     ServerUrl = StringTable.Π(),
                     FolderName = HttpUtility.UrlDecode(itemUrl)
                 };
                 task.ActionItems.Add(urlEntry);
                 ExportedFileInfo pathEntry = new ExportedFileInfo
                 {
-                    LocalPath = zp.GetVersionLabel(),
+                    LocalPath = currentVersion.GetVersionLabel(),
                     ServerUrl = StringTable.Σ(),
                     FolderName = ((zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
                 };
@@ -767,7 +767,7 @@ namespace ExportTasks
                     ActionSourceBaseURL = fileStatistics.Path,
                     ActionItemName = task.ItemName,
                     ActionDestination = targetPath,
-                    ActionFileVersion = zp.GetVersionLabel(),
+                    ActionFileVersion = currentVersion.GetVersionLabel(),
                     ActionFileSize = fileStatistics.ByteCount.ToString(),
                     ActionResult = fileStatistics.Revision,
                     ActionRemarks = fileStatistics.Owner,
@@ -808,7 +808,7 @@ namespace ExportTasks
                 exportStatistics.ListDescription = fileStatistics.Tag;
                 exportStatistics.SiteTitle = targetPath;
                 exportStatistics.OutputFolder = fileStatistics.ByteCount.ToString();
-                exportStatistics.SiteUrl = zp.GetVersionLabel();
+                exportStatistics.SiteUrl = currentVersion.GetVersionLabel();
                 exportStatistics.Status = zo.__n75d6f53eed260574c386292f();
                 exportStatistics.ListUrl = task.ItemName;
                 exportStatistics.Level = 0;
