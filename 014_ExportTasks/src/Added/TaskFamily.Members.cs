@@ -104,7 +104,7 @@ namespace ExportTasks
         private readonly ExportApi.ExportVersion currentVersion;
 
         /// <summary>The file it belongs to.</summary>
-        private readonly ExportApi.ExportFile zo;
+        private readonly ExportApi.ExportFile versionFile;
     }
 
     internal partial class ItemExporter

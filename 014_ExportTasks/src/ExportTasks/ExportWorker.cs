@@ -38,7 +38,7 @@ namespace ExportTasks
         {
             currentVersion = item;
             task = exportTask;
-            zo = currentVersion.GetContainingFile();
+            versionFile = currentVersion.GetContainingFile();
             statistics = task.Statistics;
         }
 
@@ -56,8 +56,8 @@ namespace ExportTasks
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = currentVersion.GetVersionUrl();
-                    string webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                    string itemPath = await zo.GetServerRelativePath();
+                    string webUrl = versionFile.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                    string itemPath = await versionFile.GetServerRelativePath();
                     // Without an item path the version is marked failed and the method returns
                     // before the SQLite record, the action log and the statistics are written, so
                     // nothing is recorded for it.
@@ -80,7 +80,7 @@ namespace ExportTasks
                         task.VersionMap.Add(currentVersion.__n75d6f53eed260574c386292f().ToString(), currentVersion.GetVersionLabel());
                         if (SharePointListExporter.TaskSettings.FileOptions.ExportPhysicalFile)
                         {
-                            if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
+                            if (versionFile.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
                             {
                                 await ResolveTargetPathAsync();
                             }
@@ -92,7 +92,7 @@ namespace ExportTasks
                         }
                         else
                         {
-                            if (zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
+                            if (versionFile.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
                             {
                                 // When physical files are not exported, library versions still
                                 // count toward the session tally even though nothing is written.
@@ -127,7 +127,7 @@ namespace ExportTasks
                 if (task.ExportSettings.RuleExporter.KlmznZ.Contains(StringTable.ReadTextAt32220Length100()) || task.ExportSettings.RuleExporter.KlmznZ.Contains(StringTable.ReadTextAt18902Length90()))
                 {
                     string lastVersion = string.Empty;
-                    lastVersion = statistics.Items.Where((ItemVersionRecord i) => i.SourceUrl == task.SourceUrl && i.ItemId == zo.__n75d6f53eed260574c386292f()).Select((ItemVersionRecord i) => i.Version).FirstOrDefault();
+                    lastVersion = statistics.Items.Where((ItemVersionRecord i) => i.SourceUrl == task.SourceUrl && i.ItemId == versionFile.__n75d6f53eed260574c386292f()).Select((ItemVersionRecord i) => i.Version).FirstOrDefault();
                     if (!string.IsNullOrEmpty(lastVersion))
                     {
                         double result = 0.0;
@@ -212,7 +212,7 @@ namespace ExportTasks
         {
             try
             {
-                string itemPath = await zo.GetServerRelativePath();
+                string itemPath = await versionFile.GetServerRelativePath();
                 string versionFolder = task.Context.GetVersionFolderName(currentVersion.GetVersionLabel());
                 bool useVersionFileName = false;
                 string versionFileName = string.Empty;
@@ -225,7 +225,7 @@ namespace ExportTasks
                 // This assumes itemPath starts with the list's root path. The rest after it,
                 // without leading or trailing '/', is the path inside the list. .Result blocks
                 // until the root path is available.
-                string relativePath = itemPath.Substring(zo.GetList().GetServerRelativePath().Result.Length).Trim(new char[1] { '/' });
+                string relativePath = itemPath.Substring(versionFile.GetList().GetServerRelativePath().Result.Length).Trim(new char[1] { '/' });
                 string subFolder = string.Empty;
                 // subFolder keeps only the part before the last separator, which drops the file
                 // name. A path with no separator yields no subfolder.
@@ -272,7 +272,7 @@ namespace ExportTasks
                 // value for this item.
                 if (!task.ExportSettings.TargetItem.agr.ImportTopLevelOnly && !task.ExportSettings.TargetItem.agr.ImportWithFolderStructure && !task.ExportSettings.TargetItem.agr.ImportFolderStructureOnly && !task.ExportSettings.TargetItem.agr.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.TargetItem.ags))
                 {
-                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.ags.Trim(), Convert.ToInt64(zo.__n75d6f53eed260574c386292f()));
+                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.ags.Trim(), Convert.ToInt64(versionFile.__n75d6f53eed260574c386292f()));
                     if (FileExporter.IsUnsafeRelativePath(subFolder.TrimStart(new char[1] { '\\' })))
                     {
                         throw new InvalidOperationException();
@@ -444,7 +444,7 @@ namespace ExportTasks
                                 // ResponseHeadersRead lets the body stream to disk without being
                                 // buffered in memory. A null or unsuccessful response falls back
                                 // to RPC.
-                                using (HttpResponseMessage httpResponseMessage = await zo.GetHooks().SendGetAsync(currentVersion.GetVersionUrl(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                                using (HttpResponseMessage httpResponseMessage = await versionFile.GetHooks().SendGetAsync(currentVersion.GetVersionUrl(), HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                                 {
                                     if (httpResponseMessage == null)
                                     {
@@ -550,11 +550,11 @@ namespace ExportTasks
             string itemPath = string.Empty;
             try
             {
-                webUrl = zo.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                itemPath = await zo.GetServerRelativePath();
+                webUrl = versionFile.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                itemPath = await versionFile.GetServerRelativePath();
                 string version = currentVersion.GetVersionLabel();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });
-                written = zo.GetHooks().DownloadWebFile(webUrl, relativeUrl, true, version, stream);
+                written = versionFile.GetHooks().DownloadWebFile(webUrl, relativeUrl, true, version, stream);
             }
             catch (Exception ex)
             {
@@ -645,22 +645,22 @@ namespace ExportTasks
                 {
                     // Masking keeps the existing file and writes this version under an alternate
                     // name built from the list and folder titles and the version.
-                    ItemDetails listDetails = await zo.nQbPw();
-                    ItemDetails folderDetails = await zo.GetEditorDetailsAsync();
+                    ItemDetails listDetails = await versionFile.nQbPw();
+                    ItemDetails folderDetails = await versionFile.GetEditorDetailsAsync();
                     string fileName = string.Empty;
                     if (isZipped)
                     {
                         List<string> writtenEntries = task.ZipWriter.WrittenEntries;
-                        string itemPath = await zo.GetServerRelativePath();
+                        string itemPath = await versionFile.GetServerRelativePath();
                         fileName = task.Context.BuildUniqueAlternateName(writtenEntries, itemPath, listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, currentVersion.GetVersionLabel(), ZipArchiveWriter.NormalizeEntryName(entryName));
                         fileName = fileName.Trim();
                         // The zipped alternate name takes its extension from the server file name,
                         // not from entryName.
-                        targetPath = Path.Combine(folder, fileName + Path.GetExtension(await zo.RpBinZ()));
+                        targetPath = Path.Combine(folder, fileName + Path.GetExtension(await versionFile.RpBinZ()));
                     }
                     else
                     {
-                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await zo.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, currentVersion.GetVersionLabel());
+                        string alternateName = task.Context.BuildAlternateFileName(targetPath, await versionFile.GetServerRelativePath(), listDetails?.Title ?? string.Empty, folderDetails?.Title ?? string.Empty, currentVersion.GetVersionLabel());
                         targetPath = task.Context.GetUniqueFilePath(targetPath, folder, alternateName);
                     }
                 }
@@ -679,7 +679,7 @@ namespace ExportTasks
                 // The row lookup uses the item id and the escaped source URL. Zero matches inserts
                 // a new row; otherwise the row is updated. Both commands bind the same six
                 // parameters.
-                string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + currentVersion.GetVersionUrl() + StringTable.ReadText249()));
+                string query = string.Format(StringTable.ReadText247() + versionFile.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + currentVersion.GetVersionUrl() + StringTable.ReadText249()));
                 int count = 0;
                 int matches = await task.Session.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), delegate
                 {
@@ -689,7 +689,7 @@ namespace ExportTasks
                 {
                     string cmdText = string.Format(StringTable.ReadText250(), StringTable.з());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.__n75d6f53eed260574c386292f());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
@@ -704,7 +704,7 @@ namespace ExportTasks
                 {
                     string cmdText = string.Format(StringTable.ReadText255());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.__n75d6f53eed260574c386292f());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
@@ -746,7 +746,7 @@ namespace ExportTasks
                 {
                     LocalPath = currentVersion.GetVersionLabel(),
                     ServerUrl = StringTable.Σ(),
-                    FolderName = ((zo.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
+                    FolderName = ((versionFile.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary) ? targetPath : string.Empty)
                 };
                 task.ActionItems.Add(pathEntry);
             }
@@ -774,7 +774,7 @@ namespace ExportTasks
                     ActionResolutionTip = fileStatistics.Label,
                     ActionStatus = fileStatistics.Tag,
                     ActionItemType = fileStatistics.ItemCount,
-                    ActionID = zo.__n75d6f53eed260574c386292f()
+                    ActionID = versionFile.__n75d6f53eed260574c386292f()
                 };
                 task.Session.LogItemRecord(entry);
             }
@@ -795,7 +795,7 @@ namespace ExportTasks
                 {
                     resolutionCaches = new ResolutionCaches();
                 }
-                ReferrerResolver resolver = new ReferrerResolver(resolutionCaches.UrlNameMap, zo);
+                ReferrerResolver resolver = new ReferrerResolver(resolutionCaches.UrlNameMap, versionFile);
                 string id = string.Empty;
                 string key = new Uri(sourceUrl).AbsolutePath;
                 key = HttpUtility.UrlDecode(key);
@@ -809,7 +809,7 @@ namespace ExportTasks
                 exportStatistics.SiteTitle = targetPath;
                 exportStatistics.OutputFolder = fileStatistics.ByteCount.ToString();
                 exportStatistics.SiteUrl = currentVersion.GetVersionLabel();
-                exportStatistics.Status = zo.__n75d6f53eed260574c386292f();
+                exportStatistics.Status = versionFile.__n75d6f53eed260574c386292f();
                 exportStatistics.ListUrl = task.ItemName;
                 exportStatistics.Level = 0;
                 exportStatistics.Owner = "";
