@@ -148,7 +148,7 @@ namespace ExportTasks
     internal partial class AttachmentDownloader
     {
         /// <summary>The attachment.</summary>
-        private readonly ExportApi.ExportAttachment qx;
+        private readonly ExportApi.ExportAttachment _Attachment;
 
         /// <summary>The item it is attached to.</summary>
         private readonly ExportApi.ExportFile qy;

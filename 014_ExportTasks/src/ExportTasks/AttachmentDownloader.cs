@@ -55,7 +55,7 @@ namespace ExportTasks
         /// <param name="localLibraryPath">The local destination folder.</param>
         internal AttachmentDownloader(ExportApi.ExportAttachment file, ExportApi.ExportFile libraryItem, ExportTaskBase subTask, string localLibraryPath)
         {
-            qx = file;
+            _Attachment = file;
             qy = libraryItem;
             _DestinationFolder = localLibraryPath;
             _SubTask = subTask;
@@ -75,8 +75,8 @@ namespace ExportTasks
             {
                 // Server-relative path of the attachment, reused by the masking rename and the
                 // fallback download.
-                string serverRelativePath = qx.__n35486bd99d56c30be7b46863();
-                string fileName = qx.RpBinZ();
+                string serverRelativePath = _Attachment.__n35486bd99d56c30be7b46863();
+                string fileName = _Attachment.RpBinZ();
                 string libraryPath = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 string localFilePath = Path.Combine(_DestinationFolder, fileName);
                 bool isActionRequired = true;
@@ -84,7 +84,7 @@ namespace ExportTasks
                 // Builds the address the HTTP route requests from the library path and the
                 // server-relative path.
                 _FilePath = Converters.TextConverter.BuildKey(new Uri(libraryPath), serverRelativePath);
-                _FileSize = await qx.__naca6d4e37debfe7d592652fd();
+                _FileSize = await _Attachment.__naca6d4e37debfe7d592652fd();
 
                 _HyperActionRow.ByteCount = _FileSize;
                 _TotalFileSize = _HyperActionRow.ByteCount;
@@ -326,9 +326,9 @@ namespace ExportTasks
                         // The routes are tried in order: the file's own stream copy when
                         // supported, the legacy route when preferred or when the path matches an
                         // excluded suffix, otherwise HTTP GET streamed from the headers.
-                        if (qx.SupportsFeature(default(ExportApi.ExportAttachment.FeatureSupported)))
+                        if (_Attachment.SupportsFeature(default(ExportApi.ExportAttachment.FeatureSupported)))
                         {
-                            if (!await qx.CopyContentToAsync(fileStream))
+                            if (!await _Attachment.CopyContentToAsync(fileStream))
                             {
                                 DownloadUsingFallback(fileStream);
                             }
@@ -434,7 +434,7 @@ namespace ExportTasks
             // caller's logs.
             if (TryDownloadFile(fileStream))
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), qx.__n35486bd99d56c30be7b46863() });
+                DiagnosticLogger.GetActiveLogWriter().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), _Attachment.__n35486bd99d56c30be7b46863() });
             }
             else
             {
@@ -469,7 +469,7 @@ namespace ExportTasks
             {
                 string method = StringTable.н();
                 string siteUrl = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                fileUrl = new Uri(new Uri(siteUrl), qx.__n35486bd99d56c30be7b46863()).OriginalString;
+                fileUrl = new Uri(new Uri(siteUrl), _Attachment.__n35486bd99d56c30be7b46863()).OriginalString;
                 // Decoding before taking the substring means the relative path handed to the
                 // legacy call holds unescaped characters.
                 fileUrl = Uri.UnescapeDataString(fileUrl);
