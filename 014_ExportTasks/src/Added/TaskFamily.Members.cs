@@ -151,7 +151,7 @@ namespace ExportTasks
         private readonly ExportApi.ExportAttachment _Attachment;
 
         /// <summary>The item it is attached to.</summary>
-        private readonly ExportApi.ExportFile qy;
+        private readonly ExportApi.ExportFile _ParentItem;
 
         /// <summary>The signed-in context it is downloaded through.</summary>
         private readonly ExportApi.ExportHooks qz;

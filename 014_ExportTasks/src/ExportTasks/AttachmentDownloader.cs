@@ -56,7 +56,7 @@ namespace ExportTasks
         internal AttachmentDownloader(ExportApi.ExportAttachment file, ExportApi.ExportFile libraryItem, ExportTaskBase subTask, string localLibraryPath)
         {
             _Attachment = file;
-            qy = libraryItem;
+            _ParentItem = libraryItem;
             _DestinationFolder = localLibraryPath;
             _SubTask = subTask;
             qz = libraryItem.GetHooks();
@@ -77,7 +77,7 @@ namespace ExportTasks
                 // fallback download.
                 string serverRelativePath = _Attachment.__n35486bd99d56c30be7b46863();
                 string fileName = _Attachment.RpBinZ();
-                string libraryPath = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                string libraryPath = _ParentItem.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 string localFilePath = Path.Combine(_DestinationFolder, fileName);
                 bool isActionRequired = true;
 
@@ -100,7 +100,7 @@ namespace ExportTasks
                 if (SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
                 {
                     localFilePath = Path.Combine(_DestinationFolder, _SubTask.SessionId.ToString(), fileName);
-                    _ZipFilePath = Path.Combine(_DestinationFolder, string.Concat(qy.__n75d6f53eed260574c386292f(), StringTable.ReadText271()));
+                    _ZipFilePath = Path.Combine(_DestinationFolder, string.Concat(_ParentItem.__n75d6f53eed260574c386292f(), StringTable.ReadText271()));
                     // Reassigned after localFilePath is built, so WriteFileAsync and the later zip
                     // setup see the session subfolder.
                     _DestinationFolder = Path.Combine(_DestinationFolder, _SubTask.SessionId.ToString());
@@ -159,14 +159,14 @@ namespace ExportTasks
                 {
                     // Masking renames only when a same-named file already exists; site and list
                     // titles feed the new name and default to empty when unavailable.
-                    var currentUserInfo = await qy.nQbPw();
+                    var currentUserInfo = await _ParentItem.nQbPw();
 
                     string siteName = currentUserInfo?.Title ?? string.Empty;
-                    var currentUserProperties = await qy.GetEditorDetailsAsync();
+                    var currentUserProperties = await _ParentItem.GetEditorDetailsAsync();
 
                     string libraryTitle = currentUserProperties?.Title ?? string.Empty;
 
-                    string maskedFilePath = _SubTask.Context.MaskFileName(localFilePath, serverRelativePath, siteName, libraryTitle, qy.GetUIVersionString());
+                    string maskedFilePath = _SubTask.Context.MaskFileName(localFilePath, serverRelativePath, siteName, libraryTitle, _ParentItem.GetUIVersionString());
                     localFilePath = _SubTask.Context.BuildUniqueFilePath(localFilePath, _DestinationFolder, maskedFilePath);
 
                     currentUserInfo = null;
@@ -214,20 +214,20 @@ namespace ExportTasks
                 // Name is the text after the last slash; with no slash the whole path is used.
                 logEntry.ActionItemName = _FilePath.Substring(_FilePath.LastIndexOf('/') + 1);
                 logEntry.ActionDestination = _LocalFilePath;
-                logEntry.ActionFileVersion = qy.GetUIVersionString();
+                logEntry.ActionFileVersion = _ParentItem.GetUIVersionString();
                 logEntry.ActionFileSize = _FileSize.ToString();
                 logEntry.ActionResult = _HyperActionRow.Revision;
                 logEntry.ActionRemarks = _HyperActionRow.Owner;
                 logEntry.ActionResolutionTip = _HyperActionRow.Title;
                 logEntry.ActionStatus = _HyperActionRow.Path;
                 logEntry.ActionItemType = _HyperActionRow.ItemCount;
-                logEntry.ActionID = qy.__n75d6f53eed260574c386292f();
+                logEntry.ActionID = _ParentItem.__n75d6f53eed260574c386292f();
                 _SubTask.Session.LogItemRecord(logEntry);
             }
             catch (Exception ex)
             {
                 // The error log itself blocks on an async call through .Result.
-                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { qy.__n75d6f53eed260574c386292f(), qy.GetList().GetServerRelativePath().Result, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { _ParentItem.__n75d6f53eed260574c386292f(), _ParentItem.GetList().GetServerRelativePath().Result, ex.Message });
             }
         }
  
@@ -241,14 +241,14 @@ namespace ExportTasks
                 // If the lookup fails, _ResolutionCache stays null and the next line throws into
                 // the catch below.
                 _SubTask.Session.ResolutionCachesByPage.TryGetValue(_SubTask.ExportSettings.TargetItem.XewKZ, out _ResolutionCache);
-                ReferrerResolver resolver = new ReferrerResolver(_ResolutionCache.UrlNameMap, qy);
+                ReferrerResolver resolver = new ReferrerResolver(_ResolutionCache.UrlNameMap, _ParentItem);
                 string loginName = string.Empty;
                 _FileUpdateRow.ContentType = resolver.ResolveFromQuery(ref loginName);
                 _FileUpdateRow.Tag = loginName;
                 _FileUpdateRow.SiteTitle = _LocalFilePath;
                 _FileUpdateRow.OutputFolder = _FileSize.ToString();
-                _FileUpdateRow.SiteUrl = qy.GetUIVersionString();
-                _FileUpdateRow.Status = qy.__n75d6f53eed260574c386292f();
+                _FileUpdateRow.SiteUrl = _ParentItem.GetUIVersionString();
+                _FileUpdateRow.Status = _ParentItem.__n75d6f53eed260574c386292f();
                 _FileUpdateRow.ListUrl = _SubTask.ItemName;
                 _FileUpdateRow.ListDescription = _HyperActionRow.Path;
                 _FileUpdateRow.Level = 0;
@@ -273,7 +273,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { qy.__n75d6f53eed260574c386292f(), ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { _ParentItem.__n75d6f53eed260574c386292f(), ex.Message });
             }
         }
 
@@ -468,7 +468,7 @@ namespace ExportTasks
             try
             {
                 string method = StringTable.н();
-                string siteUrl = qy.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                string siteUrl = _ParentItem.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 fileUrl = new Uri(new Uri(siteUrl), _Attachment.__n35486bd99d56c30be7b46863()).OriginalString;
                 // Decoding before taking the substring means the relative path handed to the
                 // legacy call holds unescaped characters.
