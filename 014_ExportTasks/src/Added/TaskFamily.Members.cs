@@ -154,7 +154,7 @@ namespace ExportTasks
         private readonly ExportApi.ExportFile _ParentItem;
 
         /// <summary>The signed-in context it is downloaded through.</summary>
-        private readonly ExportApi.ExportHooks qz;
+        private readonly ExportApi.ExportHooks _Hooks;
     }
 
     internal partial class ItemExporter6

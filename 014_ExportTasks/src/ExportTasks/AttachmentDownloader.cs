@@ -59,7 +59,7 @@ namespace ExportTasks
             _ParentItem = libraryItem;
             _DestinationFolder = localLibraryPath;
             _SubTask = subTask;
-            qz = libraryItem.GetHooks();
+            _Hooks = libraryItem.GetHooks();
         }
         #endregion
 
@@ -341,7 +341,7 @@ namespace ExportTasks
                         {
                             // ResponseHeadersRead keeps the body unbuffered, so large attachments
                             // are copied straight to disk.
-                            using (HttpResponseMessage response = await qz.SendGetAsync(_FilePath, HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
+                            using (HttpResponseMessage response = await _Hooks.SendGetAsync(_FilePath, HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
                             {
                                 if (response != null && response.IsSuccessStatusCode)
                                 {
@@ -376,7 +376,7 @@ namespace ExportTasks
 
                 // The byte totals receive the on-disk size a second time only when this value is 2
                 // or lower.
-                if ((int)qz.__nb51a80b70327edd44be69cbd() <= 2)
+                if ((int)_Hooks.__nb51a80b70327edd44be69cbd() <= 2)
                 {
                     Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _FileSize);
@@ -476,7 +476,7 @@ namespace ExportTasks
                 // Assumes fileUrl starts with siteUrl; a shorter result throws and is reported as
                 // a failed download.
                 relativeUrl = fileUrl.Substring(siteUrl.Length).TrimStart('/');
-                isDownloaded = qz.DownloadWebFile(siteUrl, relativeUrl, true, method, fileStream);
+                isDownloaded = _Hooks.DownloadWebFile(siteUrl, relativeUrl, true, method, fileStream);
             }
             catch (Exception ex)
             {
