@@ -165,7 +165,7 @@ namespace ExportTasks
 
         internal MetadataRuleExporter2 RuleExporter => RuleExporterProperty;
 
-        internal System.Threading.Tasks.Task<ZipArchiveWriter> wf(string path) => GetOrLoadSite(path);
+        internal System.Threading.Tasks.Task<ZipArchiveWriter> GetZipWriterAsync(string path) => GetOrLoadSite(path);
     }
 
     internal abstract partial class ItemExporter2

@@ -390,7 +390,7 @@ namespace ExportTasks
                 {
                     #region assignDirectoryForAttachmentCompress
                     _SubTask.ZipPath = _DestinationFolder;
-                    _SubTask.ZipWriter = await _SubTask.ExportSettings.wf(_ZipFilePath);
+                    _SubTask.ZipWriter = await _SubTask.ExportSettings.GetZipWriterAsync(_ZipFilePath);
                     #endregion
                 }
 

@@ -509,7 +509,7 @@ namespace ExportTasks
                             if (task.ZipWriter == null)
                             {
                                 task.ZipPath = targetFolder + StringTable.д() + task.SessionId;
-                                task.ZipWriter = await task.ExportSettings.wf(targetPath);
+                                task.ZipWriter = await task.ExportSettings.GetZipWriterAsync(targetPath);
                             }
                         }
                         // The same timestamp is passed for both date arguments.
