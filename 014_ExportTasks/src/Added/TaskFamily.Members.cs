@@ -249,7 +249,7 @@ namespace App.Sharepoint.Export
         /// and nothing calls that.</summary>
         internal string LocalPath = string.Empty;
 
-        internal Pelvera.SPListX.Exporting.Model.FolderOptions agr => FolderSettings;
+        internal Pelvera.SPListX.Exporting.Model.FolderOptions FolderExportOptions => FolderSettings;
 
         internal Pelvera.SPListX.Exporting.Model.FolderOptions Options => FolderSettings;
 

@@ -102,7 +102,7 @@ namespace ExportTasks
             {
                 // In folder-structure-only mode no file content is exported. The item is counted
                 // as skipped in both counters.
-                if(this.Settings.CurrentItem.agr.ImportFolderStructureOnly)
+                if(this.Settings.CurrentItem.FolderExportOptions.ImportFolderStructureOnly)
                 {
                     this.ResultInfo.ResultNumber = 0;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
@@ -110,7 +110,7 @@ namespace ExportTasks
                     System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                     return false;
                 }
-                else if(this.Settings.CurrentItem.agr.ImportTopLevelOnly)
+                else if(this.Settings.CurrentItem.FolderExportOptions.ImportTopLevelOnly)
                 {
                     // Removing the last segment (the item name) and any trailing '/' leaves the
                     // parent's path. Its comparison form depends on the item type below: folders
@@ -336,10 +336,10 @@ namespace ExportTasks
                         // fallback below supplies a path.
                         if
                         (
-                            !this.Settings.CurrentItem.agr.ImportTopLevelOnly && 
-                            !this.Settings.CurrentItem.agr.ImportWithFolderStructure && 
-                            !this.Settings.CurrentItem.agr.ImportFolderStructureOnly &&
-                            !this.Settings.CurrentItem.agr.DoNotImportAnyContent
+                            !this.Settings.CurrentItem.FolderExportOptions.ImportTopLevelOnly && 
+                            !this.Settings.CurrentItem.FolderExportOptions.ImportWithFolderStructure && 
+                            !this.Settings.CurrentItem.FolderExportOptions.ImportFolderStructureOnly &&
+                            !this.Settings.CurrentItem.FolderExportOptions.DoNotImportAnyContent
                         )
                         {
                             webDirectory = string.Empty;
