@@ -80,7 +80,7 @@ namespace ExportTasks
 
         internal bool csi => IsCancelled;
 
-        internal ExportResult ack
+        internal ExportResult RunResult
         {
             get { return Result; }
             set { Result = value; }

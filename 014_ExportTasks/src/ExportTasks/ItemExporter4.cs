@@ -12,7 +12,7 @@ namespace ExportTasks
     /// <summary>
     /// Runs one export target: fills the per-target resolution cache, records statistics and an
     /// action log entry, then checks each item against the metadata rules and queues the matches.
-    /// The outcome is always written to exporter.ack, whatever path the run takes.
+    /// The outcome is always written to exporter.RunResult, whatever path the run takes.
     /// </summary>
     internal class ItemExporter4
     {
@@ -105,19 +105,19 @@ namespace ExportTasks
                 // was also flagged. A cancel is reported ahead of the evaluation limit.
                 if (!exporter.csh)
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.CouldntContinue;
+                    exporter.RunResult = SharePointListExporter.ExportResult.CouldntContinue;
                 }
                 else if (exporter.csi)
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.InCompleteByCancellation;
+                    exporter.RunResult = SharePointListExporter.ExportResult.InCompleteByCancellation;
                 }
                 else if (!EvalLimitGuard.xc3OUZ())
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.InCompleteByEvalLimit;
+                    exporter.RunResult = SharePointListExporter.ExportResult.InCompleteByEvalLimit;
                 }
                 else
                 {
-                    exporter.ack = SharePointListExporter.ExportResult.Complete;
+                    exporter.RunResult = SharePointListExporter.ExportResult.Complete;
                 }
             }
         }
