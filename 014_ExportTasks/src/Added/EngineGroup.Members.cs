@@ -78,7 +78,7 @@ namespace ExportTasks
         // the outcome, the per-row caches and the statistics log.
         internal bool csh => CanProceed;
 
-        internal bool csi => IsCancelled;
+        internal bool WasCancelled => IsCancelled;
 
         internal ExportResult RunResult
         {

@@ -107,7 +107,7 @@ namespace ExportTasks
                 {
                     exporter.RunResult = SharePointListExporter.ExportResult.CouldntContinue;
                 }
-                else if (exporter.csi)
+                else if (exporter.WasCancelled)
                 {
                     exporter.RunResult = SharePointListExporter.ExportResult.InCompleteByCancellation;
                 }
