@@ -287,9 +287,9 @@ namespace App.Resources
     public abstract partial class MetadataResolver
     {
         /// <summary>The signed-in context of the column's list.</summary>
-        internal readonly ExportApi.ExportHooks ajg;
+        internal readonly ExportApi.ExportHooks ListHooks;
 
-        protected ExportApi.ExportHooks Context => ajg;
+        protected ExportApi.ExportHooks Context => ListHooks;
     }
 
     public partial class PageTitleMetadata

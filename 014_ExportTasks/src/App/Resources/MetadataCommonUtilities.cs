@@ -24,7 +24,7 @@ namespace App.Resources
             FieldType = string.Empty;
             DefaultValue = string.Empty;
             Field = headerHandler;
-            this.ajg = headerHandler.GetHooks();
+            this.ListHooks = headerHandler.GetHooks();
             ColumnName = headerHandler.GetDisplayName();
             FieldType = headerHandler.GetFieldTypeName();
             DefaultValue = defaultValue;
