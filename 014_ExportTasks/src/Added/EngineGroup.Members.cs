@@ -2,7 +2,7 @@
 // their files use and none declares (missing from the first commit). The files name the engine's queues and
 // tables under the names of their own versions; each name here hands on to the one the engine builds:
 //   cru, MetadataRunner          -> the metadata handler (MetadataExporter jobs)
-//   cry, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
+//   TargetResolver, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
 //   crx, SecondaryQueue          -> the record processor (resolved targets that are only counted)
 //   csa/csb/csc/csd/ViewTable/cse    -> the metadata data set and its list, column, flag, view and extra tables
@@ -22,7 +22,7 @@ namespace ExportTasks
 
         internal BufferedExportHandler MetadataRunner => exportHandler;
 
-        internal ServiceDataWorker cry => serviceWorker;
+        internal ServiceDataWorker TargetResolver => serviceWorker;
 
         internal ServiceDataWorker ExportRunner => serviceWorker;
 

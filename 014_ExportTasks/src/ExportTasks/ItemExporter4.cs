@@ -79,7 +79,7 @@ namespace ExportTasks
                                 {
                                     break;
                                 }
-                                await exporter.cry.ow(itemContext).ConfigureAwait(false);
+                                await exporter.TargetResolver.ow(itemContext).ConfigureAwait(false);
                             }
                         }
                         catch (Exception ex)
