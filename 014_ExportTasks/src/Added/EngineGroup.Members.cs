@@ -4,7 +4,7 @@
 //   cru, MetadataRunner          -> the metadata handler (MetadataExporter jobs)
 //   TargetResolver, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
-//   crx, SecondaryQueue          -> the record processor (resolved targets that are only counted)
+//   RecordQueue, SecondaryQueue          -> the record processor (resolved targets that are only counted)
 //   csa/csb/csc/csd/ViewTable/cse    -> the metadata data set and its list, column, flag, view and extra tables
 //   csf/slvhnZ/ListResultRows            -> the result data set and its summary and list tables
 //   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; crq -> the run's account
@@ -28,7 +28,7 @@ namespace ExportTasks
 
         internal BufferedExportWorker PrimaryQueue => exportWorker;
 
-        internal RecordBufferProcessor crx => recordProcessor;
+        internal RecordBufferProcessor RecordQueue => recordProcessor;
 
         internal RecordBufferProcessor SecondaryQueue => recordProcessor;
 

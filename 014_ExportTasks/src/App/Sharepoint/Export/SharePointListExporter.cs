@@ -40,7 +40,7 @@ namespace App.Sharepoint.Export
                 // The resolved info has to be on the context before the context is handed on, so
                 // this await comes before the call on the next line.
                 context.info = await this.ahx.ResolveItemAsync(context);
-                await this.ahx.crx.ow(context);
+                await this.ahx.RecordQueue.ow(context);
             }
             catch (Exception exception)
             {
