@@ -7,7 +7,7 @@
 //   RecordQueue, SecondaryQueue          -> the record processor (resolved targets that are only counted)
 //   csa/csb/csc/csd/ViewTable/cse    -> the metadata data set and its list, column, flag, view and extra tables
 //   csf/slvhnZ/ListResultRows            -> the result data set and its summary and list tables
-//   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; crq -> the run's account
+//   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; AccountDomain -> the run's account
 using System;
 using System.Collections.Concurrent;
 using System.Data;
@@ -50,7 +50,7 @@ namespace ExportTasks
 
         internal DataTable ListResultRows => resultListTable;
 
-        internal string crq => sourceDomain;
+        internal string AccountDomain => sourceDomain;
 
         internal bool csg => CanContinue;
 

@@ -37,7 +37,7 @@ namespace ExportTasks
 					// that same row instead of adding another one.
 					if (State.SettingsRow == null)
 					{
-						State.SettingsRow = xb.slvhnZ.Rows.Add(State.SessionId, State.IsIncluded, xb.crq, StringTable.Χ(), State.Owner);
+						State.SettingsRow = xb.slvhnZ.Rows.Add(State.SessionId, State.IsIncluded, xb.AccountDomain, StringTable.Χ(), State.Owner);
 					}
 					else
 					{
@@ -47,7 +47,7 @@ namespace ExportTasks
 						{
 							State.SessionId,
 							State.IsIncluded,
-							xb.crq,
+							xb.AccountDomain,
 							StringTable.Χ(),
 							State.Owner
 						};
