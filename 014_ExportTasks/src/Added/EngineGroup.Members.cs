@@ -76,7 +76,7 @@ namespace ExportTasks
 
         // The names the site exporter (ItemExporter4) uses: whether the run may go on, whether it was cancelled,
         // the outcome, the per-row caches and the statistics log.
-        internal bool csh => CanProceed;
+        internal bool NotHalted => CanProceed;
 
         internal bool WasCancelled => IsCancelled;
 

@@ -101,9 +101,9 @@ namespace ExportTasks
             finally
             {
                 // The checks run in a fixed order, and the first one that matches decides the
-                // result. When csh is false the run counts as unable to continue, even if a cancel
+                // result. When NotHalted is false the run counts as unable to continue, even if a cancel
                 // was also flagged. A cancel is reported ahead of the evaluation limit.
-                if (!exporter.csh)
+                if (!exporter.NotHalted)
                 {
                     exporter.RunResult = SharePointListExporter.ExportResult.CouldntContinue;
                 }
