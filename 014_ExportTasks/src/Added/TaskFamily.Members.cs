@@ -2,7 +2,7 @@
 // ExportWorker, ItemExporter, AttachmentDownloader; missing from the first commit) and of what they read. The family
 // names the engine, the item and its statistics under the names of its versions; each name here hands on to the one
 // the engine and its model hold. Counters that are raised with Interlocked are renamed in the callers to the fields of
-// TransferStatistics (the fullest counters class): the engine keeps one for what was done (crz, Statistics) and one
+// TransferStatistics (the fullest counters class): the engine keeps one for what was done (TransferTally, Statistics) and one
 // for what is expected (ExpectedStatistics, Progress); per list they go to the list's record (ExportContext2: ItemTotal seen,
 // RowCount exported, FolderCount folders, SkippedCount skipped, and the sizes).
 using System.Collections.Concurrent;
@@ -193,7 +193,7 @@ namespace ExportTasks
         internal static string DatabasePath => string.Format(App.Resources.StringTable.DatabasePathFormat(), string.Concat(AppFolders.GetDataFolder(), App.Resources.StringTable.PathSeparatorText(), ((Pelvera.SPListX.TaskBase)TaskSettings).GetTaskName()), App.Resources.StringTable.DatabaseKey());
 
         /// <summary>What the tasks did.</summary>
-        internal TransferStatistics crz => transferStatistics;
+        internal TransferStatistics TransferTally => transferStatistics;
 
         internal TransferStatistics Statistics => transferStatistics;
 

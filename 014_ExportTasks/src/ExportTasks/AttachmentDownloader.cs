@@ -316,9 +316,9 @@ namespace ExportTasks
                 {
                     // Attempt counters rise once per opened stream, whether or not the download
                     // then succeeds.
-                    Interlocked.Increment(ref _SubTask.Session.crz.AttemptTally);
+                    Interlocked.Increment(ref _SubTask.Session.TransferTally.AttemptTally);
                     Interlocked.Increment(ref _SubTask.ExportSettings.ItemDataRecord.RowCount);
-                    Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);
+                    Interlocked.Add(ref _SubTask.Session.TransferTally.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _TotalFileSize);
 
                     try
@@ -381,7 +381,7 @@ namespace ExportTasks
                     Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _FileSize);
-                    Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);
+                    Interlocked.Add(ref _SubTask.Session.TransferTally.TotalByteCount, _FileSize);
                 }
 
                 // The zip writer is created lazily by the first attachment that completes, and

@@ -96,7 +96,7 @@ namespace ExportTasks
                             {
                                 // When physical files are not exported, library versions still
                                 // count toward the session tally even though nothing is written.
-                                Interlocked.Increment(ref task.Session.crz.AttemptTally);
+                                Interlocked.Increment(ref task.Session.TransferTally.AttemptTally);
                             }
                             fileStatistics.Tag = StringTable.ReadText279();
                             task.HasVersions = true;
@@ -397,10 +397,10 @@ namespace ExportTasks
                     {
                         try
                         {
-                            Interlocked.Increment(ref task.Session.crz.AttemptTally);
+                            Interlocked.Increment(ref task.Session.TransferTally.AttemptTally);
                             Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.RowCount);
                             Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, currentVersion.__naca6d4e37debfe7d592652fd());
-                            Interlocked.Add(ref task.Session.crz.TotalByteCount, currentVersion.__naca6d4e37debfe7d592652fd());
+                            Interlocked.Add(ref task.Session.TransferTally.TotalByteCount, currentVersion.__naca6d4e37debfe7d592652fd());
                             fileStatistics.Author = targetPath;
                             task.HasVersions = true;
                             if (!task.Session.csg)
@@ -610,7 +610,7 @@ namespace ExportTasks
                         fileStatistics.Revision = 0;
                         exportStatistics.ListDescription = StringTable.ReadText259();
                         Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.SkippedCount);
-                        Interlocked.Increment(ref task.Session.crz.SkippedTally);
+                        Interlocked.Increment(ref task.Session.TransferTally.SkippedTally);
                     }
                 }
                 else if (SharePointListExporter.TaskSettings.FileOptions.FileOverWriteOption)

@@ -61,7 +61,7 @@ namespace ExportTasks
                 {
                     this.ResultInfo.ResultNumber = -1;
                     this.RecordData.ResultNumber = -1;
-                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.ErrorCount);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.ErrorCount);
                 }
                 
                 System.Uri siteUri = new System.Uri(this.ExportedFile.GetList().GetWeb().__n35486bd99d56c30be7b46863());
@@ -106,7 +106,7 @@ namespace ExportTasks
                 {
                     this.ResultInfo.ResultNumber = 0;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                     System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                     return false;
                 }
@@ -129,7 +129,7 @@ namespace ExportTasks
                         {
                             this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
+                            System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                             
                             // Unlike the other skip branches, this one does not increment
                             // ItemDataRecord.SkippedCount.
@@ -142,7 +142,7 @@ namespace ExportTasks
                         {
                             this.ResultInfo.ResultNumber = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
+                            System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                             System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                             return false;
                         }
@@ -184,7 +184,7 @@ namespace ExportTasks
                         this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
                         this.RecordData.ResultNumber = 0;
                         
-                        System.Threading.Interlocked.Increment(ref this.ListEngine.crz.SkippedTally);
+                        System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                         System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                         
                         return false;
@@ -227,8 +227,8 @@ namespace ExportTasks
                         await PrepareAsync();
                     }
                     
-                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.CompletedTally);
-                    System.Threading.Interlocked.Increment(ref this.ListEngine.crz.ProcessedTally);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.CompletedTally);
+                    System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.ProcessedTally);
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText279();
                 }
                 else
