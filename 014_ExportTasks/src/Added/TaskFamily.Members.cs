@@ -257,7 +257,7 @@ namespace App.Sharepoint.Export
 
         internal ExportTasks.SharePointListExporter.ItemType Type => ItemKind;
 
-        internal int XewKZ => Index;
+        internal int TargetIndex => Index;
 
         internal int ListId => Index;
 

@@ -240,7 +240,7 @@ namespace ExportTasks
             {
                 // If the lookup fails, _ResolutionCache stays null and the next line throws into
                 // the catch below.
-                _SubTask.Session.ResolutionCachesByPage.TryGetValue(_SubTask.ExportSettings.TargetItem.XewKZ, out _ResolutionCache);
+                _SubTask.Session.ResolutionCachesByPage.TryGetValue(_SubTask.ExportSettings.TargetItem.TargetIndex, out _ResolutionCache);
                 ReferrerResolver resolver = new ReferrerResolver(_ResolutionCache.UrlNameMap, _ParentItem);
                 string loginName = string.Empty;
                 _FileUpdateRow.ContentType = resolver.ResolveFromQuery(ref loginName);

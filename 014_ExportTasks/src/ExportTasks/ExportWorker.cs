@@ -790,7 +790,7 @@ namespace ExportTasks
             {
                 // When no cache exists for this key, a new one is used for this call only. It is
                 // not stored in the session dictionary.
-                task.Session.ResolutionCachesByPage.TryGetValue(task.ExportSettings.TargetItem.XewKZ, out resolutionCaches);
+                task.Session.ResolutionCachesByPage.TryGetValue(task.ExportSettings.TargetItem.TargetIndex, out resolutionCaches);
                 if (resolutionCaches == null)
                 {
                     resolutionCaches = new ResolutionCaches();
