@@ -1,7 +1,7 @@
 // Members of the engine group (ExportTasks.SharePointListExporter and the workers, walkers and jobs around it) that
 // their files use and none declares (missing from the first commit). The files name the engine's queues and
 // tables under the names of their own versions; each name here hands on to the one the engine builds:
-//   cru, MetadataRunner          -> the metadata handler (MetadataExporter jobs)
+//   MetadataHandler, MetadataRunner          -> the metadata handler (MetadataExporter jobs)
 //   TargetResolver, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
 //   RecordQueue, SecondaryQueue          -> the record processor (resolved targets that are only counted)
@@ -18,7 +18,7 @@ namespace ExportTasks
     {
         internal int BufferCapacity => workerCount;
 
-        internal BufferedExportHandler cru => exportHandler;
+        internal BufferedExportHandler MetadataHandler => exportHandler;
 
         internal BufferedExportHandler MetadataRunner => exportHandler;
 

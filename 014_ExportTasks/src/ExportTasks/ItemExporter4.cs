@@ -67,7 +67,7 @@ namespace ExportTasks
                                 // The metadata export is queued before the item export, so each
                                 // matching item gets both in that order. A break at the check
                                 // below can leave the metadata queued without its item.
-                                await exporter.cru.ow(new MetadataExporter(exporter, item)).ConfigureAwait(false);
+                                await exporter.MetadataHandler.ow(new MetadataExporter(exporter, item)).ConfigureAwait(false);
                                 ExportContext itemContext = new ExportContext()
                                 {
                                     qs = item,

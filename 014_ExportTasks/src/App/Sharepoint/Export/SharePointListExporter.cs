@@ -58,7 +58,7 @@ namespace App.Sharepoint.Export
                 {
                     // The metadata step is awaited to completion before the queue item is
                     // processed, so the rules are in place before export starts.
-                    await this.ahx.cru.ow(new ExportTasks.MetadataExporter(this.ahx, this.currentList)).ConfigureAwait(false);
+                    await this.ahx.MetadataHandler.ow(new ExportTasks.MetadataExporter(this.ahx, this.currentList)).ConfigureAwait(false);
                     ExportTasks.ExportContext context = new ExportTasks.ExportContext() { qs = this.currentList, title = this.listTitle, definition = this.target };
                     await this.ahx.ProcessQueueItemAsync(context);
                 }
