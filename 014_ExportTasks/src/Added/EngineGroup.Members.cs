@@ -6,7 +6,7 @@
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
 //   RecordQueue, SecondaryQueue          -> the record processor (resolved targets that are only counted)
 //   csa/csb/csc/csd/ViewTable/cse    -> the metadata data set and its list, column, flag, view and extra tables
-//   csf/slvhnZ/ListResultRows            -> the result data set and its summary and list tables
+//   csf/SummaryTable/ListResultRows            -> the result data set and its summary and list tables
 //   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; AccountDomain -> the run's account
 using System;
 using System.Collections.Concurrent;
@@ -46,7 +46,7 @@ namespace ExportTasks
 
         internal DataSet csf => resultDataSet;
 
-        internal DataTable slvhnZ => resultSummaryTable;
+        internal DataTable SummaryTable => resultSummaryTable;
 
         internal DataTable ListResultRows => resultListTable;
 

@@ -37,7 +37,7 @@ namespace ExportTasks
 					// that same row instead of adding another one.
 					if (State.SettingsRow == null)
 					{
-						State.SettingsRow = xb.slvhnZ.Rows.Add(State.SessionId, State.IsIncluded, xb.AccountDomain, StringTable.Χ(), State.Owner);
+						State.SettingsRow = xb.SummaryTable.Rows.Add(State.SessionId, State.IsIncluded, xb.AccountDomain, StringTable.Χ(), State.Owner);
 					}
 					else
 					{
@@ -52,7 +52,7 @@ namespace ExportTasks
 							State.Owner
 						};
 					}
-					xb.slvhnZ.AcceptChanges();
+					xb.SummaryTable.AcceptChanges();
 				}
 				catch (Exception ex)
 				{
