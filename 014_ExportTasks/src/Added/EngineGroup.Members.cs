@@ -117,7 +117,7 @@ namespace ExportTasks
     {
         internal void Write(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
 
-        internal void ph(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
+        internal void WriteEntry(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
     }
 
     internal partial class ViewExporter

@@ -269,7 +269,7 @@ namespace ExportTasks
                     _FileUpdateRow.ExportedBytes = _FileSize;
                 }
 
-                _SubTask.Session.ExtendedLog.ph(_FileUpdateRow);
+                _SubTask.Session.ExtendedLog.WriteEntry(_FileUpdateRow);
             }
             catch (Exception ex)
             {

@@ -829,7 +829,7 @@ namespace ExportTasks
                 {
                     exportStatistics.ExportedBytes = fileStatistics.ByteCount;
                 }
-                task.Session.ExtendedLog.ph(exportStatistics);
+                task.Session.ExtendedLog.WriteEntry(exportStatistics);
             }
             catch (Exception ex)
             {

@@ -178,7 +178,7 @@ namespace ExportTasks
                 this.statistics.Notes = String.Empty;
                 this.statistics.ExportedBytes = 0L;
                 this.statistics.TotalBytes = 0L;
-                this.exporter.ExtendedLog.ph(this.statistics);
+                this.exporter.ExtendedLog.WriteEntry(this.statistics);
             }
             catch (Exception ex)
             {
