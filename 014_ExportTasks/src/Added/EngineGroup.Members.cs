@@ -164,7 +164,7 @@ namespace App.Sharepoint.Export
 {
     internal partial class SharePointListExporter
     {
-        private readonly ExportTasks.SharePointListExporter ahx;
+        private readonly ExportTasks.SharePointListExporter listEngine;
 
         private readonly ExportApi.ExportOptions currentList;
     }

@@ -18,7 +18,7 @@ namespace App.Sharepoint.Export
             // The field is set to the empty string first, then replaced by the title argument,
             // which may itself be null.
             this.listTitle = string.Empty;
-            this.ahx = exporter;
+            this.listEngine = exporter;
             this.apiContext = context;
             this.currentList = options;
             this.listTitle = title;
@@ -39,8 +39,8 @@ namespace App.Sharepoint.Export
                 context.definition = this.target;
                 // The resolved info has to be on the context before the context is handed on, so
                 // this await comes before the call on the next line.
-                context.info = await this.ahx.ResolveItemAsync(context);
-                await this.ahx.RecordQueue.ow(context);
+                context.info = await this.listEngine.ResolveItemAsync(context);
+                await this.listEngine.RecordQueue.ow(context);
             }
             catch (Exception exception)
             {
@@ -54,13 +54,13 @@ namespace App.Sharepoint.Export
             {
                 // When no metadata rules apply, nothing is exported and the method returns without
                 // logging.
-                if (await this.ahx.HasMetadataRulesAsync(this.currentList))
+                if (await this.listEngine.HasMetadataRulesAsync(this.currentList))
                 {
                     // The metadata step is awaited to completion before the queue item is
                     // processed, so the rules are in place before export starts.
-                    await this.ahx.MetadataHandler.ow(new ExportTasks.MetadataExporter(this.ahx, this.currentList)).ConfigureAwait(false);
+                    await this.listEngine.MetadataHandler.ow(new ExportTasks.MetadataExporter(this.listEngine, this.currentList)).ConfigureAwait(false);
                     ExportTasks.ExportContext context = new ExportTasks.ExportContext() { qs = this.currentList, title = this.listTitle, definition = this.target };
-                    await this.ahx.ProcessQueueItemAsync(context);
+                    await this.listEngine.ProcessQueueItemAsync(context);
                 }
             }
             catch (Exception exception)
