@@ -1,4 +1,4 @@
-// The site settings' flags under the names that 039's export wizard pages of other versions set them by. JTTHxZ and
+// The site settings' flags under the names that 039's export wizard pages of other versions set them by. UsesSharedCredentials and
 // StoredFlag are set where the built batch view (TaskSettingsBatchView) sets HasSharedCredentials, for the same
 // account choice, so they are that flag; the others name settings of their own, kept with the task.
 using System.Xml.Serialization;
@@ -9,7 +9,7 @@ namespace Pelvera.XPlica.Exporting.Model
     {
         /// <summary>HasSharedCredentials (ExportWizard CredentialsPage, SiteCredentialsPage, ExportTemplateWizard DestinationSitePage).</summary>
         [XmlIgnore]
-        public bool JTTHxZ { get { return HasSharedCredentials; } set { HasSharedCredentials = value; } }
+        public bool UsesSharedCredentials { get { return HasSharedCredentials; } set { HasSharedCredentials = value; } }
 
         /// <summary>HasSharedCredentials (ExportTemplateWizard CredentialManagerStepV2).</summary>
         [XmlIgnore]

@@ -277,13 +277,13 @@ Public Class DestinationSitePage
             taskSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
             taskSettings.DestinationSite.UserContextName = Environment.UserDomainName & "\" & Environment.UserName
             taskSettings.DestinationSite.SaveCredential = False
-            ' JTTHxZ receives the impersonation result only for current identity. The other branch
+            ' UsesSharedCredentials receives the impersonation result only for current identity. The other branch
             ' always writes False.
-            taskSettings.DestinationSite.JTTHxZ = Me.impersonationActive
+            taskSettings.DestinationSite.UsesSharedCredentials = Me.impersonationActive
 
         Else
             taskSettings.DestinationSite.Provider = StsProvider.Other
-            taskSettings.DestinationSite.JTTHxZ = False
+            taskSettings.DestinationSite.UsesSharedCredentials = False
             If Me.UseUserContextOption.Checked Then
                 If String.Equals(UserNameComboBox.Text, Environment.UserDomainName & "\" & Environment.UserName, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Compare("*#*H/o8%*%)*#*", PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0 Then
                     taskSettings.DestinationSite.UseCurrentlyLoggedOnUser = True

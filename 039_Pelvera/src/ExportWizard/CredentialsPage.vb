@@ -143,11 +143,11 @@ Partial Friend Class CredentialsPage
                 Me.siteSettings.SourceSite.UseCurrentlyLoggedOnUser = False
                 Me.siteSettings.SourceSite.UserContextName = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
                 Me.siteSettings.SourceSite.SaveCredential = False
-                Me.siteSettings.SourceSite.JTTHxZ = Me.sourceIntegratedSetting
+                Me.siteSettings.SourceSite.UsesSharedCredentials = Me.sourceIntegratedSetting
                 Me.siteSettings.SourceSite.AuthenticationMode = SPAuthenticationMode.IntegratedWindows
             Else
                 Me.siteSettings.SourceSite.Provider = StsProvider.SharePoint
-                Me.siteSettings.SourceSite.JTTHxZ = False
+                Me.siteSettings.SourceSite.UsesSharedCredentials = False
                 ' Default for any index the Select Case below does not match. With no selection
                 ' (-1) the site is saved as WindowsSSO.
                 Me.siteSettings.SourceSite.AuthenticationMode = SPAuthenticationMode.WindowsSSO
@@ -195,11 +195,11 @@ Partial Friend Class CredentialsPage
                 Me.siteSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
                 Me.siteSettings.DestinationSite.UserContextName = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
                 Me.siteSettings.DestinationSite.SaveCredential = False
-                Me.siteSettings.DestinationSite.JTTHxZ = Me.destinationIntegratedSetting
+                Me.siteSettings.DestinationSite.UsesSharedCredentials = Me.destinationIntegratedSetting
                 Me.siteSettings.DestinationSite.AuthenticationMode = SPAuthenticationMode.IntegratedWindows
             Else
                 Me.siteSettings.DestinationSite.Provider = StsProvider.SharePoint
-                Me.siteSettings.DestinationSite.JTTHxZ = False
+                Me.siteSettings.DestinationSite.UsesSharedCredentials = False
                 ' Same default as for the source: an unmatched or missing selection is saved as
                 ' WindowsSSO.
                 Me.siteSettings.DestinationSite.AuthenticationMode = SPAuthenticationMode.WindowsSSO

@@ -108,7 +108,7 @@ Friend Class SiteCredentialsPage
             currentSettings.SourceSite.UserContextType = SiteCredentialType.UseStoredProfile
             currentSettings.SourceSite.UserContextName = SourceUserComboBox.Text.Trim
             currentSettings.SourceSite.SaveCredential = True
-            currentSettings.SourceSite.JTTHxZ = False
+            currentSettings.SourceSite.UsesSharedCredentials = False
             currentSettings.SourceSite.UseCurrentlyLoggedOnUser = False
             currentSettings.SourceSite.Provider = StsProvider.SharePoint
 
@@ -132,7 +132,7 @@ Friend Class SiteCredentialsPage
             currentSettings.DestinationSite.UserContextName = DestinationUserComboBox.Text.Trim
             currentSettings.DestinationSite.SaveCredential = True
             currentSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
-            currentSettings.DestinationSite.JTTHxZ = False
+            currentSettings.DestinationSite.UsesSharedCredentials = False
             currentSettings.DestinationSite.Provider = StsProvider.SharePoint
 
             If AppHost.CredentialStore.ProfileExists(usernameOld) Then
