@@ -82,7 +82,7 @@ namespace ExportApi
         // The names the file tasks (FileExporter, ExportWorker, AttachmentDownloader) read the item by: its title,
         // name, size, unique id, version label and id, versions, attachments, author and editor, and whether it
         // has attachments.
-        public string BYp5WZ() => Target.Title;
+        public string ReadTitle() => Target.Title;
 
         /// <summary>The signed-in context the item is read through.</summary>
         public ExportHooks GetHooks() => new ExportHooks(Target.Context);
@@ -301,7 +301,7 @@ namespace ExportApi
 
     public partial class ExportOptions
     {
-        public string BYp5WZ() => List.Title;
+        public string ReadTitle() => List.Title;
 
         /// <summary>The list's content types, read.</summary>
         public async Task<IList<ContentItem>> __nbdad10256f4eaa36bf307de3()

@@ -133,7 +133,7 @@ namespace ExportApi
 
         public Guid __n75d6f53eed260574c386292f() => Web.ID;
 
-        public string BYp5WZ() => Web.Title;
+        public string ReadTitle() => Web.Title;
 
         public string GetServerRelativePath() => Web.ServerRelativeUrl;
 

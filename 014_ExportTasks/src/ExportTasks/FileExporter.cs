@@ -31,7 +31,7 @@ namespace ExportTasks
 
             try
             {
-                this.CurrentItemName = this.ExportedFile.BYp5WZ();
+                this.CurrentItemName = this.ExportedFile.ReadTitle();
                 System.Guid folderWebId = await this.ExportedFile.GetUniqueIdAsync();
                 this.LogGuid = folderWebId;
             

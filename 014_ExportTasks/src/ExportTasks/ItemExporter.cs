@@ -423,7 +423,7 @@ namespace ExportTasks
 						}
 
 						DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.GetList().BYp5WZ(), StringTable.DecodeAt2422Len46());
+							StringTable.ReadText010(), session.GetList().ReadTitle(), StringTable.DecodeAt2422Len46());
 
 						// Columns are fetched in parallel, up to twice the processor count, each
 						// with its own server call.
@@ -485,7 +485,7 @@ namespace ExportTasks
 					catch (Exception ex)
 					{
 						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-							StringTable.ReadText010(), session.GetList().BYp5WZ(), column.GetDisplayName(), ex.Message);
+							StringTable.ReadText010(), session.GetList().ReadTitle(), column.GetDisplayName(), ex.Message);
 					}
 
 					// Advanced for every file version; AddVersionFieldAsync decrements it when the
@@ -1029,7 +1029,7 @@ namespace ExportTasks
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().BYp5WZ(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
+						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().ReadTitle(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
 							ex.Message);
 					}
 				}

@@ -163,7 +163,7 @@ namespace ExportTasks
                 this.statistics.OutputFolder = StringTable.ReadText365();
                 this.statistics.SiteUrl = StringTable.ReadText365();
                 this.statistics.Status = String.Empty;
-                this.statistics.ListUrl = this.context.BYp5WZ();
+                this.statistics.ListUrl = this.context.ReadTitle();
                 this.statistics.Level = 1;
                 this.statistics.Owner = String.Empty;
                 this.statistics.Author = String.Empty;
@@ -193,7 +193,7 @@ namespace ExportTasks
                 exportingAction.SourceIndex = 0;
                 exportingAction.ActionSourceAbsoluteURL = this.context.__n35486bd99d56c30be7b46863();
                 exportingAction.ActionSourceBaseURL = this.context.__n35486bd99d56c30be7b46863();
-                exportingAction.ActionItemName = this.context.BYp5WZ();
+                exportingAction.ActionItemName = this.context.ReadTitle();
                 exportingAction.ActionDestination = this.peopleCopyDestination;
                 exportingAction.ActionFileVersion = StringTable.ReadText365();
                 exportingAction.ActionFileSize = StringTable.ReadText365();

@@ -102,7 +102,7 @@ namespace ExportTasks
                 {
                     RuleRow = RuleTable.NewRow();
                 }
-                RuleRow[StringTable.ReadTextAt25420Length18()] = context.BYp5WZ();
+                RuleRow[StringTable.ReadTextAt25420Length18()] = context.ReadTitle();
                 RuleRow[StringTable.ReadText337()] = context.GetServerRelativePath();
             }
         }
