@@ -26,7 +26,7 @@ namespace ExportApi
         /// <summary>The attachment's server-relative address.</summary>
         public string __n35486bd99d56c30be7b46863() => Target.Url;
 
-        public string RpBinZ() => Target.Name;
+        public string GetItemName() => Target.Name;
 
         public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
 
@@ -87,7 +87,7 @@ namespace ExportApi
         /// <summary>The signed-in context the item is read through.</summary>
         public ExportHooks GetHooks() => new ExportHooks(Target.Context);
 
-        public Task<string> RpBinZ() => Target.Name;
+        public Task<string> GetItemName() => Target.Name;
 
         public Task<long> __naca6d4e37debfe7d592652fd() => Target.Size;
 
@@ -290,7 +290,7 @@ namespace ExportApi
 
         public string __n75d6f53eed260574c386292f() => id;
 
-        public string RpBinZ() => name;
+        public string GetItemName() => name;
 
         public string GetId() => id;
 

@@ -76,7 +76,7 @@ namespace ExportTasks
                 // Server-relative path of the attachment, reused by the masking rename and the
                 // fallback download.
                 string serverRelativePath = _Attachment.__n35486bd99d56c30be7b46863();
-                string fileName = _Attachment.RpBinZ();
+                string fileName = _Attachment.GetItemName();
                 string libraryPath = _ParentItem.GetList().GetWeb().__n35486bd99d56c30be7b46863();
                 string localFilePath = Path.Combine(_DestinationFolder, fileName);
                 bool isActionRequired = true;

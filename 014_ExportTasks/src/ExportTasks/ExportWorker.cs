@@ -656,7 +656,7 @@ namespace ExportTasks
                         fileName = fileName.Trim();
                         // The zipped alternate name takes its extension from the server file name,
                         // not from entryName.
-                        targetPath = Path.Combine(folder, fileName + Path.GetExtension(await versionFile.RpBinZ()));
+                        targetPath = Path.Combine(folder, fileName + Path.GetExtension(await versionFile.GetItemName()));
                     }
                     else
                     {

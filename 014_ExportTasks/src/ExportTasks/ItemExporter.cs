@@ -1042,7 +1042,7 @@ namespace ExportTasks
 				}
 
 				if (!string.IsNullOrEmpty(permissionName))
-					fields[StringTable.DecodeAt5230Len22()] = contentItems.Where(contentItem => contentItem.__n75d6f53eed260574c386292f().Equals(permissionName, StringComparison.InvariantCultureIgnoreCase)).Select(contentItem => contentItem.RpBinZ()).FirstOrDefault();
+					fields[StringTable.DecodeAt5230Len22()] = contentItems.Where(contentItem => contentItem.__n75d6f53eed260574c386292f().Equals(permissionName, StringComparison.InvariantCultureIgnoreCase)).Select(contentItem => contentItem.GetItemName()).FirstOrDefault();
 
 				records.Add(StringTable.Χ(), fields);
 
