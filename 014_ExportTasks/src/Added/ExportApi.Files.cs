@@ -103,7 +103,7 @@ namespace ExportApi
 
         public bool HasAttachments() => Target.HasAttachments;
 
-        public async Task<ItemDetails> nQbPw()
+        public async Task<ItemDetails> GetAuthorDetailsAsync()
         {
             SPPrincipalCache author = await Target.Author;
             return author == null ? null : new ItemDetails(author);
@@ -143,7 +143,7 @@ namespace ExportApi
         /// <summary>The version id the export database records for the file (as the other file tasks write it).</summary>
         public string GetAuthor() => ParseVersion(Target.UIVersionString).ToString();
 
-        public Task<ItemDetails> GetFileDetailsAsync() => nQbPw();
+        public Task<ItemDetails> GetFileDetailsAsync() => GetAuthorDetailsAsync();
 
         public Task<ItemDetails> GetExtensionDetailsAsync() => GetEditorDetailsAsync();
 
@@ -463,7 +463,7 @@ namespace ExportApi
     {
         public ExportContext GetSite() => GetWeb();
 
-        public Task<ItemDetails> GetAuthorAsync() => nQbPw();
+        public Task<ItemDetails> GetAuthorAsync() => GetAuthorDetailsAsync();
 
         public Task<ItemDetails> GetEditorAsync() => GetEditorDetailsAsync();
 

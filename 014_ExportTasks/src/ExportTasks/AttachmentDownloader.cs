@@ -159,7 +159,7 @@ namespace ExportTasks
                 {
                     // Masking renames only when a same-named file already exists; site and list
                     // titles feed the new name and default to empty when unavailable.
-                    var currentUserInfo = await _ParentItem.nQbPw();
+                    var currentUserInfo = await _ParentItem.GetAuthorDetailsAsync();
 
                     string siteName = currentUserInfo?.Title ?? string.Empty;
                     var currentUserProperties = await _ParentItem.GetEditorDetailsAsync();

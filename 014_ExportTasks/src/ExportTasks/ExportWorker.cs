@@ -645,7 +645,7 @@ namespace ExportTasks
                 {
                     // Masking keeps the existing file and writes this version under an alternate
                     // name built from the list and folder titles and the version.
-                    ItemDetails listDetails = await versionFile.nQbPw();
+                    ItemDetails listDetails = await versionFile.GetAuthorDetailsAsync();
                     ItemDetails folderDetails = await versionFile.GetEditorDetailsAsync();
                     string fileName = string.Empty;
                     if (isZipped)
