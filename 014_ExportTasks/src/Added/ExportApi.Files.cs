@@ -319,7 +319,7 @@ namespace ExportApi
     public partial class ExportContext
     {
         /// <summary>The web's time zone as a system zone; 011 maps no SharePoint zone ids, so callers match by name.</summary>
-        public Task<TimeZoneInfo> b3xyB() => Task.FromResult<TimeZoneInfo>(null);
+        public Task<TimeZoneInfo> GetTimeZoneAsync() => Task.FromResult<TimeZoneInfo>(null);
 
         /// <summary>The name of the web's time zone (its regional settings).</summary>
         public async Task<string> GetTimeZoneName()

@@ -532,7 +532,7 @@ namespace ExportTasks
 				}
 
 				#region "-- Conversion FileModified Time To UTC Time --"
-				TimeZoneInfo timeZone = await session.GetList().GetWeb().b3xyB();
+				TimeZoneInfo timeZone = await session.GetList().GetWeb().GetTimeZoneAsync();
 
 				// Falls back to a system zone whose display name equals the site's zone name,
 				// ignoring case. With no match the date is written unconverted.
@@ -634,7 +634,7 @@ namespace ExportTasks
 								{
 									if (fieldVersion.Attributes[fieldAttribute] != null)
 									{
-										var timeZone = await session.GetList().GetWeb().b3xyB();
+										var timeZone = await session.GetList().GetWeb().GetTimeZoneAsync();
 
 										#region "-- Conversion FileModified Time To UTC Time --"
 										var timeZoneName = await session.GetList().GetWeb().GetTimeZoneName();
