@@ -263,7 +263,7 @@ namespace App.Sharepoint.Export
 
         internal ExportApi.ExportItem Folder => FolderItem;
 
-        internal ExportApi.ExportItem SWwCbZ => FolderItem;
+        internal ExportApi.ExportItem StartFolder => FolderItem;
 
         internal string AbsoluteUrl => SiteUrl;
 

@@ -243,9 +243,9 @@ namespace ExportTasks
                 if (task.ExportSettings.TargetItem.TargetKind == SharePointListExporter.ItemType.Folder)
                 {
                     int startIndex = 0;
-                    if (task.ExportSettings.TargetItem.SWwCbZ != null)
+                    if (task.ExportSettings.TargetItem.StartFolder != null)
                     {
-                        startIndex = task.ExportSettings.TargetItem.SWwCbZ.GetServerRelativePath().LastIndexOf('/');
+                        startIndex = task.ExportSettings.TargetItem.StartFolder.GetServerRelativePath().LastIndexOf('/');
                     }
                     subFolder = itemPath.Substring(startIndex);
                     // If the trimmed path has no separator, LastIndexOf returns -1 and Substring
