@@ -58,7 +58,7 @@ namespace d
             BackupSemantics = 0x02000000
         }
 
-        /// <summary>WIN32_FIND_DATA; akb and akc are the high and low halves of the file size.</summary>
+        /// <summary>WIN32_FIND_DATA; nFileSizeHigh and akc are the high and low halves of the file size.</summary>
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]
         internal struct WIN32_FIND_DATA
         {
@@ -66,7 +66,7 @@ namespace d
             public System.Runtime.InteropServices.ComTypes.FILETIME ftCreationTime;
             public System.Runtime.InteropServices.ComTypes.FILETIME ftLastAccessTime;
             public System.Runtime.InteropServices.ComTypes.FILETIME ftLastWriteTime;
-            public uint akb;
+            public uint nFileSizeHigh;
             public uint akc;
             public uint dwReserved0;
             public uint dwReserved1;

@@ -288,7 +288,7 @@ namespace FileSystem
                             new string[] { StringTable.ReadTextAt31970Length38(), new System.ComponentModel.Win32Exception(lastError).Message });
                         return 0;
                     }
-                    var hi = (uint)ofilesize.akb;
+                    var hi = (uint)ofilesize.nFileSizeHigh;
                     var lo = (uint)ofilesize.akc;
                     // Joins the two 32-bit halves. For example, hi 1 and lo 5 give 4294967301.
                     return fileSize = ((long)hi << 32) + lo;
