@@ -58,7 +58,7 @@ namespace d
             BackupSemantics = 0x02000000
         }
 
-        /// <summary>WIN32_FIND_DATA; nFileSizeHigh and akc are the high and low halves of the file size.</summary>
+        /// <summary>WIN32_FIND_DATA; nFileSizeHigh and nFileSizeLow are the high and low halves of the file size.</summary>
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]
         internal struct WIN32_FIND_DATA
         {
@@ -67,7 +67,7 @@ namespace d
             public System.Runtime.InteropServices.ComTypes.FILETIME ftLastAccessTime;
             public System.Runtime.InteropServices.ComTypes.FILETIME ftLastWriteTime;
             public uint nFileSizeHigh;
-            public uint akc;
+            public uint nFileSizeLow;
             public uint dwReserved0;
             public uint dwReserved1;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]

@@ -289,7 +289,7 @@ namespace FileSystem
                         return 0;
                     }
                     var hi = (uint)ofilesize.nFileSizeHigh;
-                    var lo = (uint)ofilesize.akc;
+                    var lo = (uint)ofilesize.nFileSizeLow;
                     // Joins the two 32-bit halves. For example, hi 1 and lo 5 give 4294967301.
                     return fileSize = ((long)hi << 32) + lo;
                 }
