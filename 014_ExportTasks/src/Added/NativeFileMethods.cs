@@ -12,7 +12,7 @@ namespace d
     {
         /// <summary>MAX_PATH: from this length a file path takes the long-path form.</summary>
         internal const int MinLengthToUseLongPath = 260;
-        internal const int lb = MinLengthToUseLongPath;
+        internal const int LongPathLength = MinLengthToUseLongPath;
 
         /// <summary>MAX_PATH less room for an 8.3 file name: the longest ordinary directory path.</summary>
         internal const int SafeLengthForMaxFileNameLength = 248;

@@ -24,7 +24,7 @@ namespace FileSystem
         {
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     if (!FileExists(filepath))
                     {
@@ -85,7 +85,7 @@ namespace FileSystem
                 // Trimming happens before the length check, so surrounding whitespace never pushes
                 // a path into the long-path branch.
                 filepath = filepath.Trim();
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     NativeFileMethods.FileAccess fileaccess;
                     if (filemode == System.IO.FileMode.Append)
@@ -142,7 +142,7 @@ namespace FileSystem
             FileStream fStream = null;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     var ofileaccess = (NativeFileMethods.FileAccess)fileaccess;
                     var ofilemode = (NativeFileMethods.CreationDisposition)filemode;
@@ -199,7 +199,7 @@ namespace FileSystem
             {
                 // Short paths come back unchanged. For long paths the directory is expanded
                 // natively and the file name is appended again.
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     string strFPath = string.Empty;
                     string strDname = string.Empty;
@@ -274,7 +274,7 @@ namespace FileSystem
             var fileSize = 0L;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     NativeFileMethods.WIN32_FIND_DATA ofilesize;
                     fileHandle = NativeFileMethods.EENMA(ToExtendedPath(filepath), out ofilesize);
@@ -419,7 +419,7 @@ namespace FileSystem
             try
             {
                 // Any exception, such as a null path, makes this return true.
-                if (filepath.Length < NativeFileMethods.lb)
+                if (filepath.Length < NativeFileMethods.LongPathLength)
                 {
                     return false;
                 }
@@ -459,7 +459,7 @@ namespace FileSystem
         }
 
         /// <summary>
-        /// Uses the la threshold rather than lb. The other two times passed to the native call come
+        /// Uses the la threshold rather than LongPathLength. The other two times passed to the native call come
         /// from shared static fields, which hold the values last set by any call or the class load
         /// time, so those stamps can be overwritten too.
         /// </summary>
@@ -595,7 +595,7 @@ namespace FileSystem
             lpError = string.Empty;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     if (!NativeFileMethods.lj(ToExtendedPath(filepath)))
                     {
@@ -629,7 +629,7 @@ namespace FileSystem
             bool ret = false;
             try
             {
-                if (filepath.Length >= NativeFileMethods.lb)
+                if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     var file = ToExtendedPath(filepath);
                     // A file exists when the attribute query does not return the sentinel value
