@@ -16,7 +16,7 @@ namespace d
 
         /// <summary>MAX_PATH less room for an 8.3 file name: the longest ordinary directory path.</summary>
         internal const int SafeLengthForMaxFileNameLength = 248;
-        internal const int la = SafeLengthForMaxFileNameLength;
+        internal const int MaxDirectoryLength = SafeLengthForMaxFileNameLength;
 
         internal const uint InvalidFileAttributes = 0xFFFFFFFF;
         internal const uint kz = InvalidFileAttributes;

@@ -369,7 +369,7 @@ namespace FileSystem
         }
 
         /// <summary>
-        /// The uncpath argument is ignored and used only as a local. Only the first la characters
+        /// The uncpath argument is ignored and used only as a local. Only the first MaxDirectoryLength characters
         /// are expanded natively, and the rest is appended unchanged.
         /// </summary>
         private static string ResolveUncPath(string longdir, string uncpath)
@@ -379,10 +379,10 @@ namespace FileSystem
             uncpath = string.Empty;
             try
             {
-                if (longdir.Length >= NativeFileMethods.la)
+                if (longdir.Length >= NativeFileMethods.MaxDirectoryLength)
                 {
-                    sInt = longdir.Substring(0, NativeFileMethods.la);
-                    uncpath = longdir.Substring(NativeFileMethods.la);
+                    sInt = longdir.Substring(0, NativeFileMethods.MaxDirectoryLength);
+                    uncpath = longdir.Substring(NativeFileMethods.MaxDirectoryLength);
                 }
                 else
                 {
@@ -459,7 +459,7 @@ namespace FileSystem
         }
 
         /// <summary>
-        /// Uses the la threshold rather than LongPathLength. The other two times passed to the native call come
+        /// Uses the MaxDirectoryLength threshold rather than LongPathLength. The other two times passed to the native call come
         /// from shared static fields, which hold the values last set by any call or the class load
         /// time, so those stamps can be overwritten too.
         /// </summary>
@@ -472,7 +472,7 @@ namespace FileSystem
                 creationTime = (dt).ToFileTimeUtc();
                 SafeFileHandle sHandle = null;
 
-                if (filepath.Length >= NativeFileMethods.la)
+                if (filepath.Length >= NativeFileMethods.MaxDirectoryLength)
                 {
                     OpenExistingHandle(filepath, ref sHandle);
 
@@ -509,7 +509,7 @@ namespace FileSystem
                 lastWriteTime = (dt).ToFileTimeUtc();
                 SafeFileHandle sHandle = null;
 
-                if (filepath.Length >= NativeFileMethods.la)
+                if (filepath.Length >= NativeFileMethods.MaxDirectoryLength)
                 {
                     OpenExistingHandle(filepath, ref sHandle);
 
@@ -670,8 +670,8 @@ namespace FileSystem
         {
             try
             {
-                // Paths at or above la are returned as given, without normalization.
-                if (filepath.Length >= NativeFileMethods.la)
+                // Paths at or above MaxDirectoryLength are returned as given, without normalization.
+                if (filepath.Length >= NativeFileMethods.MaxDirectoryLength)
                     return filepath;
             }
             catch (Exception ex)
