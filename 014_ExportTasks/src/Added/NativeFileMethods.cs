@@ -19,7 +19,7 @@ namespace d
         internal const int MaxDirectoryLength = SafeLengthForMaxFileNameLength;
 
         internal const uint InvalidFileAttributes = 0xFFFFFFFF;
-        internal const uint kz = InvalidFileAttributes;
+        internal const uint NoFileAttributes = InvalidFileAttributes;
 
         internal static readonly char[] PathSeparators = { '\\' };
         internal static readonly char[] le = PathSeparators;

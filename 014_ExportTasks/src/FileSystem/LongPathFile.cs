@@ -633,8 +633,8 @@ namespace FileSystem
                 {
                     var file = ToExtendedPath(filepath);
                     // A file exists when the attribute query does not return the sentinel value
-                    // kz.
-                    return ret = NativeFileMethods.GetFileAttributes(file) != NativeFileMethods.kz;
+                    // NoFileAttributes.
+                    return ret = NativeFileMethods.GetFileAttributes(file) != NativeFileMethods.NoFileAttributes;
                 }
             }
             catch (Exception ex)
