@@ -22,7 +22,7 @@ namespace d
         internal const uint NoFileAttributes = InvalidFileAttributes;
 
         internal static readonly char[] PathSeparators = { '\\' };
-        internal static readonly char[] le = PathSeparators;
+        internal static readonly char[] SeparatorChars = PathSeparators;
 
         [Flags]
         internal enum FileAccess : uint

@@ -345,7 +345,7 @@ namespace FileSystem
         }
 
         /// <summary>
-        /// UNC paths lose their leading characters from NativeFileMethods.le and get the UNC
+        /// UNC paths lose their leading characters from NativeFileMethods.SeparatorChars and get the UNC
         /// extended prefix. Every other path, including one Uri cannot parse, gets the plain
         /// prefix.
         /// </summary>
@@ -356,7 +356,7 @@ namespace FileSystem
                 bool yes = new Uri(uio).IsUnc;
                 if (yes)
                 {
-                    uio = uio.TrimStart(NativeFileMethods.le);
+                    uio = uio.TrimStart(NativeFileMethods.SeparatorChars);
                     return StringTable.ReadTextAt29958Length16() + uio;
                 }
             }
