@@ -14,7 +14,7 @@ namespace MetadataFileWriters
     internal abstract class ExportSession
     {
         /// <summary>The list's name: the XML root element.</summary>
-        internal readonly string lm;
+        internal readonly string RootName;
 
         /// <summary>The file being written.</summary>
         internal readonly string lo;
@@ -26,7 +26,7 @@ namespace MetadataFileWriters
 
         protected ExportSession(string name, string path, string extension, ExportApi.ExportOptions list)
         {
-            lm = name;
+            RootName = name;
             lo = path;
             cpy = extension;
             List = list;

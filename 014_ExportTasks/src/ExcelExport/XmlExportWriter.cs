@@ -10,7 +10,7 @@ using Diagnostics2;
 namespace ExcelExport
 {
     /// <summary>
-    /// Writes rows as XML elements under a root element named from lm. A later run can reopen the
+    /// Writes rows as XML elements under a root element named from RootName. A later run can reopen the
     /// file and add rows in front of the root's closing tag.
     /// </summary>
     internal class XmlExportWriter : MetadataFileWriters.ExportSession
@@ -33,7 +33,7 @@ namespace ExcelExport
                 writer.WriteStartDocument();
                 // EncodeName escapes characters that are not legal in XML names, so a list name
                 // with spaces still gives a valid root element.
-                writer.WriteStartElement(XmlConvert.EncodeName(lm));
+                writer.WriteStartElement(XmlConvert.EncodeName(RootName));
             }
             catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt4228Len28(), new string[] { ex.Message }); }
         }
@@ -56,7 +56,7 @@ namespace ExcelExport
                 // Appending depends on the file ending exactly in the closing-tag bytes built
                 // here, with no trailing newline. Otherwise the seek lands mid-tag and the XML
                 // comes out broken.
-                closingTag = System.Text.Encoding.UTF8.GetBytes(string.Format(StringTable.DecodeAt13790Len12(), XmlConvert.EncodeName(lm)));
+                closingTag = System.Text.Encoding.UTF8.GetBytes(string.Format(StringTable.DecodeAt13790Len12(), XmlConvert.EncodeName(RootName)));
                 var stream = System.IO.File.OpenWrite(lo);
                 // This steps back over the closing tag so new rows overwrite it. EndDocument
                 // writes it back once the rows are done.
@@ -132,12 +132,12 @@ namespace ExcelExport
                                     // written.
                                     writer.WriteElementString(XmlConvert.EncodeLocalName(header), value);
                                 }
-                                catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt30262Len34(), lm, ex.Message }); }
+                                catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt30262Len34(), RootName, ex.Message }); }
                             }
                         }
                     }
 
-                    catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), lm, ex.Message, ex.StackTrace }); }
+                    catch (Exception ex) { DiagnosticLogger.GetActiveLogWriter().WriteLine(System.Guid.NewGuid(), StringTable.DecodeAt22734Len64(), StringTable.DecodeAt34748Len46(), new string[] { StringTable.DecodeAt3860Len32(), RootName, ex.Message, ex.StackTrace }); }
                     writer.WriteEndElement();
                 }
             }
