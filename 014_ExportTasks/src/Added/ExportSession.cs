@@ -17,7 +17,7 @@ namespace MetadataFileWriters
         internal readonly string RootName;
 
         /// <summary>The file being written.</summary>
-        internal readonly string lo;
+        internal readonly string OutputPath;
 
         /// <summary>The file extension of this format.</summary>
         internal readonly string cpy;
@@ -27,14 +27,14 @@ namespace MetadataFileWriters
         protected ExportSession(string name, string path, string extension, ExportApi.ExportOptions list)
         {
             RootName = name;
-            lo = path;
+            OutputPath = path;
             cpy = extension;
             List = list;
         }
 
-        internal string cpx => lo;
+        internal string cpx => OutputPath;
 
-        internal string FilePath => lo;
+        internal string FilePath => OutputPath;
 
         internal string Extension => cpy;
 

@@ -31,14 +31,14 @@ namespace ExcelExport
             {
                 // An existing file is deleted so a new export never mixes with rows from an
                 // earlier run.
-                if (File.Exists(lo))
+                if (File.Exists(OutputPath))
                 {
-                    File.Delete(lo);
+                    File.Delete(OutputPath);
                 }
                 // FileShare.Read lets other readers open the file while it is being written.
                 // Because the old file was just deleted, OpenOrCreate always starts from an empty
                 // file.
-                this.fileStream = new FileStream(lo, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read);
+                this.fileStream = new FileStream(OutputPath, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read);
                 this.writer = new StreamWriter(this.fileStream);
             }
             catch (Exception exception)
@@ -55,7 +55,7 @@ namespace ExcelExport
                 // opens the file in append mode.
                 if ((this.writer == null) || (this.fileStream == null))
                 {
-                    this.fileStream = new FileStream(lo, FileMode.Append, FileAccess.Write);
+                    this.fileStream = new FileStream(OutputPath, FileMode.Append, FileAccess.Write);
                     this.writer = new StreamWriter(this.fileStream);
                 }
             }
@@ -73,7 +73,7 @@ namespace ExcelExport
                 {
                     // FileMode.Open has no Append flag, so the stream starts at position 0. If the
                     // file already has content, this header overwrites it.
-                    this.fileStream = new FileStream(lo, FileMode.Open);
+                    this.fileStream = new FileStream(OutputPath, FileMode.Open);
                     this.writer = new StreamWriter(this.fileStream);
                 }
                 int num = headers.Count;
@@ -136,7 +136,7 @@ namespace ExcelExport
             {
                 if ((this.fileStream == null) || (this.writer == null))
                 {
-                    this.fileStream = new FileStream(lo, FileMode.Open);
+                    this.fileStream = new FileStream(OutputPath, FileMode.Open);
                     this.writer = new StreamWriter(this.fileStream);
                 }
                 int count = headers.Count;

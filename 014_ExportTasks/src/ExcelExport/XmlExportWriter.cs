@@ -43,7 +43,7 @@ namespace ExcelExport
             StreamWriter streamWriter = null;
             try
             {
-                streamWriter = FileSystem.LongPathFile.OpenStreamWriter(lo, append, System.Text.Encoding.UTF8);
+                streamWriter = FileSystem.LongPathFile.OpenStreamWriter(OutputPath, append, System.Text.Encoding.UTF8);
             }
             catch (Exception ex) { streamWriter = null; DiagnosticLogger.GetActiveLogWriter().WriteError(System.Guid.Empty, StringTable.DecodeAt9290Len26(), StringTable.DecodeAt8798Len36(), new string[] { ex.Message }); }
             return (streamWriter);
@@ -57,7 +57,7 @@ namespace ExcelExport
                 // here, with no trailing newline. Otherwise the seek lands mid-tag and the XML
                 // comes out broken.
                 closingTag = System.Text.Encoding.UTF8.GetBytes(string.Format(StringTable.DecodeAt13790Len12(), XmlConvert.EncodeName(RootName)));
-                var stream = System.IO.File.OpenWrite(lo);
+                var stream = System.IO.File.OpenWrite(OutputPath);
                 // This steps back over the closing tag so new rows overwrite it. EndDocument
                 // writes it back once the rows are done.
                 stream.Seek(-closingTag.Length, SeekOrigin.End);
