@@ -20,7 +20,7 @@ namespace MetadataFileWriters
         internal readonly string OutputPath;
 
         /// <summary>The file extension of this format.</summary>
-        internal readonly string cpy;
+        internal readonly string FileExtension;
 
         protected readonly ExportApi.ExportOptions List;
 
@@ -28,7 +28,7 @@ namespace MetadataFileWriters
         {
             RootName = name;
             OutputPath = path;
-            cpy = extension;
+            FileExtension = extension;
             List = list;
         }
 
@@ -36,7 +36,7 @@ namespace MetadataFileWriters
 
         internal string FilePath => OutputPath;
 
-        internal string Extension => cpy;
+        internal string Extension => FileExtension;
 
         /// <summary>The list's columns, for the writers that type their cells.</summary>
         protected IList<ExportApi.ExportContext2> ColumnTypes => List?.GetFields();

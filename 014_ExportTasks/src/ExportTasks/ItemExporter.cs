@@ -708,7 +708,7 @@ namespace ExportTasks
 			try
 			{
 				string itemName = this.exportTask.Context.MetadataFileNameOf(this.exportTask.ItemName);
-				this.metadataFilePath = System.IO.Path.Combine(this.metadataPath, SharePointListExporter.SanitizeFileName(itemName)) + metadataWriter.cpy;
+				this.metadataFilePath = System.IO.Path.Combine(this.metadataPath, SharePointListExporter.SanitizeFileName(itemName)) + metadataWriter.FileExtension;
 
 				if (SharePointListExporter.TaskSettings.Metadata.AppendMetadataFile && LongPathFile.FileExists(this.metadataFilePath))
 				{
