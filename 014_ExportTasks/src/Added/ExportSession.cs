@@ -32,7 +32,7 @@ namespace MetadataFileWriters
             List = list;
         }
 
-        internal string cpx => OutputPath;
+        internal string WriterPath => OutputPath;
 
         internal string FilePath => OutputPath;
 

@@ -346,7 +346,7 @@ namespace ExportTasks
 				// Maps the temporary file to its final folder; FinalizeExport reads this entry to
 				// create the folder before the move. TryAdd keeps the first mapping if the key is
 				// already there.
-				this.settings.crr.TryAdd(metadataWriter.cpx, this.metadataPath);
+				this.settings.crr.TryAdd(metadataWriter.WriterPath, this.metadataPath);
 			}
 			catch (Exception ex)
 			{
@@ -712,7 +712,7 @@ namespace ExportTasks
 
 				if (SharePointListExporter.TaskSettings.Metadata.AppendMetadataFile && LongPathFile.FileExists(this.metadataFilePath))
 				{
-					if (LongPathFile.CopyFile(this.metadataFilePath, metadataWriter.cpx))
+					if (LongPathFile.CopyFile(this.metadataFilePath, metadataWriter.WriterPath))
 					{
 						metadataWriter.ReopenForAppend();
 					}
@@ -889,7 +889,7 @@ namespace ExportTasks
 				
 				// The target folder must exist before the move; this throws if the temporary file
 				// was never registered in InitializeExportAsync or ProcessFieldMapAsync.
-				LongPathFile2.CreateDirectory(settings.crr[metadataWriter.cpx]);
+				LongPathFile2.CreateDirectory(settings.crr[metadataWriter.WriterPath]);
 				this.metadataWriter?.FinishWriting();
 				this.spreadsheetWriter?.Save2();
 
@@ -901,12 +901,12 @@ namespace ExportTasks
 				if (string.IsNullOrWhiteSpace(moveError))
 				{
 					DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
-						StringTable.ReadTextAt28074Length40(), this.metadataWriter.cpx, this.metadataFilePath);
+						StringTable.ReadTextAt28074Length40(), this.metadataWriter.WriterPath, this.metadataFilePath);
 
-					if (LongPathFile.TryMoveFile(this.metadataWriter.cpx.Trim(), this.metadataFilePath.Trim(), out moveError) == true)
+					if (LongPathFile.TryMoveFile(this.metadataWriter.WriterPath.Trim(), this.metadataFilePath.Trim(), out moveError) == true)
 					{
 						DiagnosticLogger.GetActiveLogWriter().WriteLine(Guid.Empty, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(),
-							StringTable.ReadTextAt28074Length40(), this.metadataWriter.cpx, this.metadataFilePath, StringTable.р());
+							StringTable.ReadTextAt28074Length40(), this.metadataWriter.WriterPath, this.metadataFilePath, StringTable.р());
 					}
 				}
 				#endregion
@@ -1060,7 +1060,7 @@ namespace ExportTasks
 
 					this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
-					this.settings.crr.TryAdd(metadataWriter.cpx, this.metadataPath);
+					this.settings.crr.TryAdd(metadataWriter.WriterPath, this.metadataPath);
 				}
 
 
