@@ -1,12 +1,12 @@
 // The names under which the engine's other files queue work on a buffered processor (missing from the first
-// commit): ow (the list walkers and the site exporter) and RunAsync (the statistics calculator) post like PostAsync.
+// commit): PostItemAsync (the list walkers and the site exporter) and RunAsync (the statistics calculator) post like PostAsync.
 using System.Threading.Tasks;
 
 namespace ExportTasks
 {
     internal abstract partial class BufferedProcessor<T>
     {
-        internal Task ow(T data) => PostAsync(data);
+        internal Task PostItemAsync(T data) => PostAsync(data);
 
         internal Task RunAsync(T data) => PostAsync(data);
 

@@ -67,7 +67,7 @@ namespace ExportTasks
                                 // The metadata export is queued before the item export, so each
                                 // matching item gets both in that order. A break at the check
                                 // below can leave the metadata queued without its item.
-                                await exporter.MetadataHandler.ow(new MetadataExporter(exporter, item)).ConfigureAwait(false);
+                                await exporter.MetadataHandler.PostItemAsync(new MetadataExporter(exporter, item)).ConfigureAwait(false);
                                 ExportContext itemContext = new ExportContext()
                                 {
                                     qs = item,
@@ -79,7 +79,7 @@ namespace ExportTasks
                                 {
                                     break;
                                 }
-                                await exporter.TargetResolver.ow(itemContext).ConfigureAwait(false);
+                                await exporter.TargetResolver.PostItemAsync(itemContext).ConfigureAwait(false);
                             }
                         }
                         catch (Exception ex)

@@ -40,7 +40,7 @@ namespace App.Sharepoint.Export
                 // The resolved info has to be on the context before the context is handed on, so
                 // this await comes before the call on the next line.
                 context.info = await this.listEngine.ResolveItemAsync(context);
-                await this.listEngine.RecordQueue.ow(context);
+                await this.listEngine.RecordQueue.PostItemAsync(context);
             }
             catch (Exception exception)
             {
@@ -58,7 +58,7 @@ namespace App.Sharepoint.Export
                 {
                     // The metadata step is awaited to completion before the queue item is
                     // processed, so the rules are in place before export starts.
-                    await this.listEngine.MetadataHandler.ow(new ExportTasks.MetadataExporter(this.listEngine, this.currentList)).ConfigureAwait(false);
+                    await this.listEngine.MetadataHandler.PostItemAsync(new ExportTasks.MetadataExporter(this.listEngine, this.currentList)).ConfigureAwait(false);
                     ExportTasks.ExportContext context = new ExportTasks.ExportContext() { qs = this.currentList, title = this.listTitle, definition = this.target };
                     await this.listEngine.ProcessQueueItemAsync(context);
                 }
