@@ -70,7 +70,7 @@ namespace ExportTasks
                                 await exporter.MetadataHandler.PostItemAsync(new MetadataExporter(exporter, item)).ConfigureAwait(false);
                                 ExportContext itemContext = new ExportContext()
                                 {
-                                    qs = item,
+                                    TargetList = item,
                                     title = peopleCopyDestination,
                                     info = null,
                                     definition = target

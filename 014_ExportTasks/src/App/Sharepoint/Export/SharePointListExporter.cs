@@ -34,7 +34,7 @@ namespace App.Sharepoint.Export
             try
             {
                 ExportTasks.ExportContext context = new ExportTasks.ExportContext();
-                context.qs = this.currentList;
+                context.TargetList = this.currentList;
                 context.title = this.listTitle;
                 context.definition = this.target;
                 // The resolved info has to be on the context before the context is handed on, so
@@ -59,7 +59,7 @@ namespace App.Sharepoint.Export
                     // The metadata step is awaited to completion before the queue item is
                     // processed, so the rules are in place before export starts.
                     await this.listEngine.MetadataHandler.PostItemAsync(new ExportTasks.MetadataExporter(this.listEngine, this.currentList)).ConfigureAwait(false);
-                    ExportTasks.ExportContext context = new ExportTasks.ExportContext() { qs = this.currentList, title = this.listTitle, definition = this.target };
+                    ExportTasks.ExportContext context = new ExportTasks.ExportContext() { TargetList = this.currentList, title = this.listTitle, definition = this.target };
                     await this.listEngine.ProcessQueueItemAsync(context);
                 }
             }
