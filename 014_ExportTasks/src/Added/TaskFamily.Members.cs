@@ -275,7 +275,7 @@ namespace App.Sharepoint.Export
         /// <summary>The column whose value names the folder an item goes to; no source row sets it.</summary>
         internal string DynamicFolder = string.Empty;
 
-        internal string ags => DynamicFolder;
+        internal string DynamicFolderColumn => DynamicFolder;
 
         /// <summary>The server-relative address of the folder the target starts from.</summary>
         internal string ServerRelativeUrl => FolderItem?.GetUrl() ?? string.Empty;

@@ -270,9 +270,9 @@ namespace ExportTasks
                 // A configured field overrides the computed subfolder, but only when none of the
                 // four import restrictions is set. The subfolder then comes from that field's
                 // value for this item.
-                if (!task.ExportSettings.TargetItem.FolderExportOptions.ImportTopLevelOnly && !task.ExportSettings.TargetItem.FolderExportOptions.ImportWithFolderStructure && !task.ExportSettings.TargetItem.FolderExportOptions.ImportFolderStructureOnly && !task.ExportSettings.TargetItem.FolderExportOptions.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.TargetItem.ags))
+                if (!task.ExportSettings.TargetItem.FolderExportOptions.ImportTopLevelOnly && !task.ExportSettings.TargetItem.FolderExportOptions.ImportWithFolderStructure && !task.ExportSettings.TargetItem.FolderExportOptions.ImportFolderStructureOnly && !task.ExportSettings.TargetItem.FolderExportOptions.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.TargetItem.DynamicFolderColumn))
                 {
-                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.ags.Trim(), Convert.ToInt64(versionFile.__n75d6f53eed260574c386292f()));
+                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.DynamicFolderColumn.Trim(), Convert.ToInt64(versionFile.__n75d6f53eed260574c386292f()));
                     if (FileExporter.IsUnsafeRelativePath(subFolder.TrimStart(new char[1] { '\\' })))
                     {
                         throw new InvalidOperationException();

@@ -347,12 +347,12 @@ namespace ExportTasks
                     }
                 }
                 
-                // The folder path falls back to the value of the column named in ags, but only
+                // The folder path falls back to the value of the column named in DynamicFolderColumn, but only
                 // when no folder path was derived from the URL. The name is trimmed before the
                 // lookup.
-                if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.ags))
+                if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.DynamicFolderColumn))
                 {
-                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), System.Convert.ToInt64(this.ExportedFile.__n75d6f53eed260574c386292f()));
+                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.DynamicFolderColumn.Trim(), System.Convert.ToInt64(this.ExportedFile.__n75d6f53eed260574c386292f()));
                     columnDirectory = webDirectory;
                 }
 
