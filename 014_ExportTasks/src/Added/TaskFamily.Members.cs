@@ -203,7 +203,7 @@ namespace ExportTasks
         internal TransferStatistics Progress => expectedStatistics;
 
         /// <summary>The final paths of the metadata files, by the key of their writer.</summary>
-        internal ConcurrentDictionary<string, string> crr => sourceSiteUrlToProxySiteUrl;
+        internal ConcurrentDictionary<string, string> FinalMetadataFolders => sourceSiteUrlToProxySiteUrl;
 
         /// <summary>The task-wide item database under the names the rules read it by.</summary>
         internal SqliteWriter DBService => itemDatabase;

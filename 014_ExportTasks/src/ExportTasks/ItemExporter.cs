@@ -346,7 +346,7 @@ namespace ExportTasks
 				// Maps the temporary file to its final folder; FinalizeExport reads this entry to
 				// create the folder before the move. TryAdd keeps the first mapping if the key is
 				// already there.
-				this.settings.crr.TryAdd(metadataWriter.WriterPath, this.metadataPath);
+				this.settings.FinalMetadataFolders.TryAdd(metadataWriter.WriterPath, this.metadataPath);
 			}
 			catch (Exception ex)
 			{
@@ -889,7 +889,7 @@ namespace ExportTasks
 				
 				// The target folder must exist before the move; this throws if the temporary file
 				// was never registered in InitializeExportAsync or ProcessFieldMapAsync.
-				LongPathFile2.CreateDirectory(settings.crr[metadataWriter.WriterPath]);
+				LongPathFile2.CreateDirectory(settings.FinalMetadataFolders[metadataWriter.WriterPath]);
 				this.metadataWriter?.FinishWriting();
 				this.spreadsheetWriter?.Save2();
 
@@ -1060,7 +1060,7 @@ namespace ExportTasks
 
 					this.metadataWriter.WriteHeaderRow(this.exporter.ColumnInternalNamesList);
 
-					this.settings.crr.TryAdd(metadataWriter.WriterPath, this.metadataPath);
+					this.settings.FinalMetadataFolders.TryAdd(metadataWriter.WriterPath, this.metadataPath);
 				}
 
 
