@@ -49,7 +49,7 @@ namespace ExportTasks
         /// <returns>A bool value indicating either the input enumerable item should be exported or not.</returns>
         internal virtual async Task<bool> ExportRuleAsync()
         {
-            bool aqd = false;
+            bool shouldExport = false;
             try
             {
                 PrepareMetadataRule();
@@ -63,18 +63,18 @@ namespace ExportTasks
                 // leaves the item unexported, whichever way the rule is set.
                 if (Result == SharePointListExporter.MetadataRuleValidationResult.Satisfied && ExportIfRuleSatisfied)
                 {
-                    aqd = true;
+                    shouldExport = true;
                 }
                 else if (Result == SharePointListExporter.MetadataRuleValidationResult.NotSatisfied && ExportIfRuleSatisfied == false)
                 {
-                    aqd = true;
+                    shouldExport = true;
                 }
             }
             catch (Exception ex)
             {
                 DiagnosticLogger.GetInstance().WriteError(Guid.Empty, StringTable.DecodeAt9992Len24(), StringTable.ReadText415(), new string[]{ex.Message});
             }
-            return aqd;
+            return shouldExport;
         }
 
         protected virtual SharePointListExporter.MetadataRuleValidationResult ValidateMetadataRule()
