@@ -534,20 +534,20 @@ namespace ExportTasks
 								{
 									text += openGroup;
 								}
-								string aml = string.Empty;
+								string conditionText = string.Empty;
 								if (subRules.Operator == StringTable.DecodeAt12118Len14() || subRules.Operator == StringTable.DecodeAt11904Len22())
 								{
 									// Folder conditions start from text, so a group marker taken
 									// from the rule is carried into them.
-									aml = text + StringTable.DecodeAt1440Len2() + item.SubRules.InternalName + StringTable.DecodeAt5376Len4() + item.SubRules.Operator;
+									conditionText = text + StringTable.DecodeAt1440Len2() + item.SubRules.InternalName + StringTable.DecodeAt5376Len4() + item.SubRules.Operator;
 								}
 								else if (subRules.Operator == StringTable.DecodeAt11046Len22())
 								{
-									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(subRules.Value + StringTable.ReadTextGheStroke());
+									conditionText = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(subRules.Value + StringTable.ReadTextGheStroke());
 								}
 								else if (subRules.Operator == StringTable.DecodeAt10404Len18())
 								{
-									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + subRules.Value);
+									conditionText = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + subRules.Value);
 								}
 								else if (subRules.Operator == StringTable.DecodeAt10140Len8())
 								{
@@ -564,11 +564,11 @@ namespace ExportTasks
 											{
 												if (!string.IsNullOrEmpty(text2))
 												{
-													aml = aml + text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + text2 + StringTable.ReadTextGheStroke()) + StringTable.DecodeAt3482Len8();
+													conditionText = conditionText + text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + text2 + StringTable.ReadTextGheStroke()) + StringTable.DecodeAt3482Len8();
 												}
 											}
 										}
-										aml = aml.TrimEnd(new char[4]
+										conditionText = conditionText.TrimEnd(new char[4]
 										{
 											'a',
 											'n',
@@ -578,12 +578,12 @@ namespace ExportTasks
 									}
 									else
 									{
-										aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + subRules.Value + StringTable.ReadTextGheStroke());
+										conditionText = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + subRules.Value + StringTable.ReadTextGheStroke());
 									}
 								}
 								else if (subRules.Operator == StringTable.DecodeAt9230Len16())
 								{
-									aml = text + StringTable.DecodeAt8902Len4() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.DecodeAt8858Len6() + subRules.Value + StringTable.DecodeAt8702Len6());
+									conditionText = text + StringTable.DecodeAt8902Len4() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.DecodeAt8858Len6() + subRules.Value + StringTable.DecodeAt8702Len6());
 								}
 								else if (subRules.Type == StringTable.ReadText416())
 								{
@@ -592,12 +592,12 @@ namespace ExportTasks
 										// Here the date part is written in the same fixed
 										// format as in the item build.
 										string text3 = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.DecodeAt8368Len4() + result.Date.ToString(StringTable.DecodeAt7452Len20()) + StringTable.DecodeAt8222Len2();
-										aml = text3;
+										conditionText = text3;
 									}
 									else if (DateTime.TryParse(subRules.Value, out result))
 									{
 										string text3 = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.DecodeAt8368Len4() + result.Date.ToString(StringTable.DecodeAt7452Len20()) + StringTable.DecodeAt8222Len2();
-										aml = text3;
+										conditionText = text3;
 									}
 									else
 									{
@@ -609,7 +609,7 @@ namespace ExportTasks
 								}
 								else if (subRules.Type == StringTable.ReadText419() || subRules.Type == StringTable.ReadText420())
 								{
-									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + subRules.Value;
+									conditionText = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + subRules.Value;
 								}
 								else if (subRules.DisplayName.ToLower() == StringTable.DecodeAt2452Len14() && subRules.Type == StringTable.DecodeAt1368Len8())
 								{
@@ -617,23 +617,23 @@ namespace ExportTasks
 									{
 										subRules.Value += StringTable.DecodeAt6248Len4();
 									}
-									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
+									conditionText = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
 								}
 								else
 								{
-									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
+									conditionText = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
 								}
-								if (item.InternalRule.Contains(aml))
+								if (item.InternalRule.Contains(conditionText))
 								{
 									break;
 								}
 								if (string.Equals(internalRule, closeGroup))
 								{
 									ExportRules exportRules = item;
-									exportRules.InternalRule += aml + closeGroup;
+									exportRules.InternalRule += conditionText + closeGroup;
 									break;
 								}
-								item.InternalRule += aml;
+								item.InternalRule += conditionText;
 								break;
 							}
 							// When the matching field's type is incompatible, this is logged as an
