@@ -349,15 +349,15 @@ namespace FileSystem
         /// extended prefix. Every other path, including one Uri cannot parse, gets the plain
         /// prefix.
         /// </summary>
-        private static string ToExtendedPath(string uio)
+        private static string ToExtendedPath(string longPath)
         {
             try
             {
-                bool yes = new Uri(uio).IsUnc;
+                bool yes = new Uri(longPath).IsUnc;
                 if (yes)
                 {
-                    uio = uio.TrimStart(NativeFileMethods.SeparatorChars);
-                    return StringTable.ReadTextAt29958Length16() + uio;
+                    longPath = longPath.TrimStart(NativeFileMethods.SeparatorChars);
+                    return StringTable.ReadTextAt29958Length16() + longPath;
                 }
             }
             catch (Exception ex)
@@ -365,7 +365,7 @@ namespace FileSystem
                 Guid opId = Guid.NewGuid();
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(opId, StringTable.ReadTextAt328Length28(), StringTable.ReadTextAt29620Length24(), new string[] { ex.Message });
             }
-            return StringTable.ReadTextAt29070Length8() + uio;
+            return StringTable.ReadTextAt29070Length8() + longPath;
         }
 
         /// <summary>
