@@ -100,7 +100,7 @@ namespace d
         internal static extern uint GetShortPathNameW(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
 
         [DllImport("kernel32.dll", EntryPoint = "GetShortPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern uint lh(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
+        internal static extern uint GetShortPathName(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
 
         [DllImport("kernel32.dll", SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]

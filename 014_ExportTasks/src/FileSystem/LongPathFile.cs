@@ -221,11 +221,11 @@ namespace FileSystem
 
                     // The first call, with a null buffer, only asks for the needed length. A
                     // result of 0 means failure, which is logged before the input is returned.
-                    uint LenValue = NativeFileMethods.lh(strFPath, null, 0);
+                    uint LenValue = NativeFileMethods.GetShortPathName(strFPath, null, 0);
                     if (LenValue > 0)
                     {
                         char[] outName = new char[(int)LenValue];
-                        NativeFileMethods.lh(strFPath, outName, outName.Length);
+                        NativeFileMethods.GetShortPathName(strFPath, outName, outName.Length);
                         strFPath = new string(outName);
                         // The buffer length includes the terminator, so it is cut off at the last
                         // null character.
@@ -394,9 +394,9 @@ namespace FileSystem
                 fInt = sInt.Substring(0, len);
                 uncpath = sInt.Substring(len) + uncpath;
 
-                uint LenValue = NativeFileMethods.lh(fInt, null, 0);
+                uint LenValue = NativeFileMethods.GetShortPathName(fInt, null, 0);
                 char[] outName = new char[(int)LenValue];
-                NativeFileMethods.lh(fInt, outName, outName.Length);
+                NativeFileMethods.GetShortPathName(fInt, outName, outName.Length);
                 fInt = new string(outName);
                 int Occurence = fInt.LastIndexOf('\0');
                 if (Occurence > -1)
