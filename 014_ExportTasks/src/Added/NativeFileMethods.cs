@@ -116,7 +116,7 @@ namespace d
 
         /// <summary>FindFirstFileW: the file's find data (its size among them).</summary>
         [DllImport("kernel32.dll", EntryPoint = "FindFirstFileW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern SafeFileHandle EENMA(string lpFileName, out WIN32_FIND_DATA lpFindFileData);
+        internal static extern SafeFileHandle FindFirstFile(string lpFileName, out WIN32_FIND_DATA lpFindFileData);
 
         /// <summary>CopyFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "CopyFileW", CharSet = CharSet.Unicode, SetLastError = true)]

@@ -277,7 +277,7 @@ namespace FileSystem
                 if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
                     NativeFileMethods.WIN32_FIND_DATA ofilesize;
-                    fileHandle = NativeFileMethods.EENMA(ToExtendedPath(filepath), out ofilesize);
+                    fileHandle = NativeFileMethods.FindFirstFile(ToExtendedPath(filepath), out ofilesize);
 
                     int lastError = Marshal.GetLastWin32Error();
 
