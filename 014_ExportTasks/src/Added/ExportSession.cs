@@ -55,7 +55,7 @@ namespace MetadataFileWriters
             }
         }
 
-        internal static ExportSession lq(string path, MetadataOptions.MetadataFileType format, SpreadsheetWriter2 workbook, string name, ExportApi.ExportOptions list) => Open(path, format, workbook, name, list);
+        internal static ExportSession OpenWriter(string path, MetadataOptions.MetadataFileType format, SpreadsheetWriter2 workbook, string name, ExportApi.ExportOptions list) => Open(path, format, workbook, name, list);
 
         internal void Create()
         {

@@ -689,7 +689,7 @@ namespace ExportTasks
 
 				this.spreadsheetWriter = new SpreadsheetWriter2(metadataFile);
 
-				this.metadataWriter = ExportSession.lq(metadataFile, SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat, spreadsheetWriter, exportTask.ItemName,
+				this.metadataWriter = ExportSession.OpenWriter(metadataFile, SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat, spreadsheetWriter, exportTask.ItemName,
 					exportTask.Item.GetList());
 			}
 			catch (Exception ex)
