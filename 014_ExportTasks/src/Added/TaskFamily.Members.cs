@@ -230,7 +230,7 @@ namespace App.Sharepoint.Export
 
         internal string Action { get => Path; set => Path = value; }
 
-        internal string ahe { get => Path; set => Path = value; }
+        internal string ActionText { get => Path; set => Path = value; }
 
         internal string Detail { get => Title; set => Title = value; }
 

@@ -75,7 +75,7 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
             }
@@ -105,7 +105,7 @@ namespace ExportTasks
                 if(this.Settings.CurrentItem.FolderExportOptions.ImportFolderStructureOnly)
                 {
                     this.ResultInfo.ResultNumber = 0;
-                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
+                    this.ResultInfo.ActionText = App.Resources.StringTable.ReadText329();
                     System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                     System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                     return false;
@@ -128,7 +128,7 @@ namespace ExportTasks
                         if (this.Settings.CurrentItem.ObjectUrl != relativeWebUrl)
                         {
                             this.ResultInfo.ResultNumber = 0;
-                            this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
+                            this.ResultInfo.ActionText = App.Resources.StringTable.ReadText329();
                             System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                             
                             // Unlike the other skip branches, this one does not increment
@@ -141,7 +141,7 @@ namespace ExportTasks
                         if((await this.ExportedFile.GetList().GetServerRelativePath()) != relativeWebUrl)
                         {
                             this.ResultInfo.ResultNumber = 0;
-                            this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
+                            this.ResultInfo.ActionText = App.Resources.StringTable.ReadText329();
                             System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
                             System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                             return false;
@@ -181,7 +181,7 @@ namespace ExportTasks
                             return true;
                         }
                         this.ResultInfo.ResultNumber = 0;
-                        this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
+                        this.ResultInfo.ActionText = App.Resources.StringTable.ReadText330();
                         this.RecordData.ResultNumber = 0;
                         
                         System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.SkippedTally);
@@ -195,7 +195,7 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
                 canExport = false;
@@ -229,7 +229,7 @@ namespace ExportTasks
                     
                     System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.CompletedTally);
                     System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.ProcessedTally);
-                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText279();
+                    this.ResultInfo.ActionText = App.Resources.StringTable.ReadText279();
                 }
                 else
                 {
@@ -240,7 +240,7 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
@@ -278,7 +278,7 @@ namespace ExportTasks
                 {
                     this.ResultInfo.ResultNumber = -1;
                     this.RecordData.ResultNumber = -1;
-                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                    this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                     this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText316();
                     
                     Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError
@@ -433,7 +433,7 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
@@ -442,7 +442,7 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
@@ -500,7 +500,7 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText272();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText272();
                 this.ResultInfo.ResultRemarks = App.Resources.StringTable.ReadText273();
                 
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
@@ -509,7 +509,7 @@ namespace ExportTasks
             {
                 this.ResultInfo.ResultNumber = -1;
                 this.RecordData.ResultNumber = -1;
-                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.ActionText = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.ResultRemarks = exception.Message;
                 
                 Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
