@@ -112,7 +112,7 @@ namespace d
 
         /// <summary>SetFilePointer.</summary>
         [DllImport("kernel32.dll", EntryPoint = "SetFilePointer", SetLastError = true)]
-        internal static extern uint ll(SafeFileHandle hFile, int lDistanceToMove, IntPtr lpDistanceToMoveHigh, uint dwMoveMethod);
+        internal static extern uint SetFilePointer(SafeFileHandle hFile, int lDistanceToMove, IntPtr lpDistanceToMoveHigh, uint dwMoveMethod);
 
         /// <summary>FindFirstFileW: the file's find data (its size among them).</summary>
         [DllImport("kernel32.dll", EntryPoint = "FindFirstFileW", CharSet = CharSet.Unicode, SetLastError = true)]

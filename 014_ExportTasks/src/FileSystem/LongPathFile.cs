@@ -117,7 +117,7 @@ namespace FileSystem
                     // the existing content.
                     if (filemode == System.IO.FileMode.Append && !FileHandle.IsInvalid)
                     {
-                        NativeFileMethods.ll(FileHandle, 0, IntPtr.Zero, FILE_END);
+                        NativeFileMethods.SetFilePointer(FileHandle, 0, IntPtr.Zero, FILE_END);
                     }
                     return fStream;
                 }
@@ -173,7 +173,7 @@ namespace FileSystem
                     fStream = new FileStream(FileHandle, System.IO.FileAccess.ReadWrite);
                     if (filemode == System.IO.FileMode.Append && !FileHandle.IsInvalid)
                     {
-                        NativeFileMethods.ll(FileHandle, 0, IntPtr.Zero, FILE_END);
+                        NativeFileMethods.SetFilePointer(FileHandle, 0, IntPtr.Zero, FILE_END);
                     }
                     return fStream;
                 }
