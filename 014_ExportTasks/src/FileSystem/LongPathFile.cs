@@ -544,7 +544,7 @@ namespace FileSystem
             {
                 // Paths are passed as given, without the extended prefix. The false argument is
                 // passed through to the native copy call.
-                return NativeFileMethods.lf(srcfilepath, destfilepath, false);
+                return NativeFileMethods.CopyFileW(srcfilepath, destfilepath, false);
             }
             catch (Exception ex)
             {
