@@ -126,7 +126,7 @@ namespace d
         /// <summary>MoveFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "MoveFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lg(string lpExistingFileName, string lpNewFileName);
+        internal static extern bool MoveFileW(string lpExistingFileName, string lpNewFileName);
 
         /// <summary>DeleteFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "DeleteFileW", CharSet = CharSet.Unicode, SetLastError = true)]

@@ -562,7 +562,7 @@ namespace FileSystem
             {
                 // Only the destination gets the extended prefix. On failure, lpError carries the
                 // system message.
-                if (NativeFileMethods.lg(srcfilepath, ToExtendedPath(destfilepath)))
+                if (NativeFileMethods.MoveFileW(srcfilepath, ToExtendedPath(destfilepath)))
                 {
                     return true;
                 }
