@@ -131,6 +131,6 @@ namespace d
         /// <summary>DeleteFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "DeleteFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lj(string lpFileName);
+        internal static extern bool DeleteFileW(string lpFileName);
     }
 }

@@ -597,7 +597,7 @@ namespace FileSystem
             {
                 if (filepath.Length >= NativeFileMethods.LongPathLength)
                 {
-                    if (!NativeFileMethods.lj(ToExtendedPath(filepath)))
+                    if (!NativeFileMethods.DeleteFileW(ToExtendedPath(filepath)))
                     {
                         int ErrCode = Marshal.GetLastWin32Error();
                         Guid opId;
