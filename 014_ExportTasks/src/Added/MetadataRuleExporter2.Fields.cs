@@ -7,6 +7,6 @@ namespace ExportTasks
         private readonly ExportApi.ExportOptions exportOptions;
 
         /// <summary>The item rules, as the file tasks read them.</summary>
-        internal string KlmznZ => ItemRules;
+        internal string ItemRuleText => ItemRules;
     }
 }

@@ -124,7 +124,7 @@ namespace ExportTasks
                 // In incremental mode only versions newer than the one recorded for this item and
                 // source are exported. A recorded version that fails to parse counts as 0, so
                 // every version above 0 passes.
-                if (task.ExportSettings.RuleExporter.KlmznZ.Contains(StringTable.ReadTextAt32220Length100()) || task.ExportSettings.RuleExporter.KlmznZ.Contains(StringTable.ReadTextAt18902Length90()))
+                if (task.ExportSettings.RuleExporter.ItemRuleText.Contains(StringTable.ReadTextAt32220Length100()) || task.ExportSettings.RuleExporter.ItemRuleText.Contains(StringTable.ReadTextAt18902Length90()))
                 {
                     string lastVersion = string.Empty;
                     lastVersion = statistics.Items.Where((ItemVersionRecord i) => i.SourceUrl == task.SourceUrl && i.ItemId == versionFile.__n75d6f53eed260574c386292f()).Select((ItemVersionRecord i) => i.Version).FirstOrDefault();

@@ -168,7 +168,7 @@ namespace ExportTasks
                         this.ExportedFile, 
                         this.StatisticsData, 
                         this.ListEngine, 
-                        this.Settings.RuleExporterProperty.KlmznZ
+                        this.Settings.RuleExporterProperty.ItemRuleText
                     );
                     
                     // The result is decided only when the rule matches. A matching item is
