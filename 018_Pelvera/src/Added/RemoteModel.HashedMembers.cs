@@ -39,7 +39,7 @@ namespace Pelvera.XPlica.Exporting
         public static void ClearCachedContentTypes(this IXPlicaList list) => list.List.ResetContentTypes();
 
         /// <summary>The list's name, as the server-service client's content type association names the list.</summary>
-        public static string BYp5WZ(this IXPlicaList list) => list.List.Title;
+        public static string GetServiceListName(this IXPlicaList list) => list.List.Title;
 
         /// <summary>The list's id (the source item id of the report row).</summary>
         public static Guid __n75d6f53eed260574c386292f(this IXPlicaList list) => list.List.ID;

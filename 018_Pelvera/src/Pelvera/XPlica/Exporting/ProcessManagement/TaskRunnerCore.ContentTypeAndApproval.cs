@@ -339,7 +339,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									{
 										contentTypeNames.Add(sourceContentType.__ne4a280d20f0fb19bff4121a7);
 									}
-									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.BYp5WZ());
+									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.GetServiceListName());
 								}
 								// On association errors, the action is reported at list level:
 								// result -1, list URLs and ID, and one error per line. It is
@@ -445,7 +445,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									{
 										contentTypeNames.Add(sourceContentType.__ne4a280d20f0fb19bff4121a7);
 									}
-									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.BYp5WZ());
+									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.GetServiceListName());
 								}
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
@@ -553,7 +553,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									{
 										contentTypeNames.Add(sourceContentType.__ne4a280d20f0fb19bff4121a7);
 									}
-									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.BYp5WZ());
+									associationErrors = _x64updater.AssociateContentTypes(contentTypeNames.ToArray(), _destinationList.GetServiceListName());
 								}
 								if (associationErrors != null && associationErrors.Count() > 0)
 								{
