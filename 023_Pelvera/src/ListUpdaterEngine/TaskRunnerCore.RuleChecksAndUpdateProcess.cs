@@ -65,9 +65,9 @@ namespace ListUpdaterEngine
                                 }
                             }
                         }
-                        else if (gz == ItemActionOptions.Delete && NcQwL != string.Empty)
+                        else if (gz == ItemActionOptions.Delete && deleteRuleFilter != string.Empty)
                         {
-                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(deleteRuleFilter);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;
@@ -115,7 +115,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// Delete-only form of kr. Outside the ZLQ3L == Ћ mode, or when NcQwL is empty, it returns
+        /// Delete-only form of kr. Outside the ZLQ3L == Ћ mode, or when deleteRuleFilter is empty, it returns
         /// ErrorOccurred.
         /// </summary>
         private MetadataRuleValidationResult ks(out string message)
@@ -135,9 +135,9 @@ namespace ListUpdaterEngine
 
                     if (ZLQ3L == b.y.Ћ())
                     {
-                        if (NcQwL != string.Empty)
+                        if (deleteRuleFilter != string.Empty)
                         {
-                            DataRow[] rows = RuleConditionTable.Select(NcQwL);
+                            DataRow[] rows = RuleConditionTable.Select(deleteRuleFilter);
                             if ((rows != null) && (rows.Length == 1))
                             {
                                 result = MetadataRuleValidationResult.Satisfied;
@@ -166,7 +166,7 @@ namespace ListUpdaterEngine
         public TaskRunnerCore(string UserName, string Password, ICredentials Credentials, SPAuthenticationMode AuthenticationMode) : base(UserName, Password, Credentials, AuthenticationMode)
         {
             ga = string.Empty;
-            NcQwL = string.Empty;
+            deleteRuleFilter = string.Empty;
             gb = string.Empty;
             gc = string.Empty;
             dateRules = new List<DateRule>();

@@ -180,7 +180,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Same as kl but for delete rules, with one difference: the rule text is appended before
-        /// the empty check, so an empty rule still adds a separator. Its result goes to NcQwL.
+        /// the empty check, so an empty rule still adds a separator. Its result goes to deleteRuleFilter.
         /// </summary>
         private void km(List<DeleteRules> deleteRules)
         {
@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                         }
                     }
                     fz = fz && (gn.Metadata.FolderContentTypeOption != MetadataContentTypeOptions.Data);
-                    NcQwL = sb.ToString().Trim();
+                    deleteRuleFilter = sb.ToString().Trim();
                 }
             }
             catch (Exception er)

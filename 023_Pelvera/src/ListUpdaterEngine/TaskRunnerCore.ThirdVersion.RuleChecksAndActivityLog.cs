@@ -192,9 +192,9 @@ namespace ListUpdaterEngine
                         }
                         else if (gc == ItemActionOptions.Delete)
                         {
-                            if (NcQwL != string.Empty)
+                            if (deleteRuleFilter != string.Empty)
                             {
-                                DataRow[] drs = RuleConditionTable.Select(NcQwL);
+                                DataRow[] drs = RuleConditionTable.Select(deleteRuleFilter);
 
                                 if (drs != null && drs.Length == 1)
                                 {
@@ -271,9 +271,9 @@ namespace ListUpdaterEngine
                     // returns ErrorOccurred.
                     if (ZLQ3L == u.º())
                     {
-                        if (NcQwL != string.Empty)
+                        if (deleteRuleFilter != string.Empty)
                         {
-                            DataRow[] drs = RuleConditionTable.Select(NcQwL);
+                            DataRow[] drs = RuleConditionTable.Select(deleteRuleFilter);
 
                             if (drs != null && drs.Length == 1)
                             {

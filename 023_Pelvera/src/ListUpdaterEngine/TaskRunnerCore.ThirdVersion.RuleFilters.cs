@@ -178,9 +178,9 @@ namespace ListUpdaterEngine
                         }
                     }
                     this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
-                    // The delete expression is kept in NcQwL, apart from the update expression in
+                    // The delete expression is kept in deleteRuleFilter, apart from the update expression in
                     // gg.
-                    this.NcQwL = filter.ToString().Trim();
+                    this.deleteRuleFilter = filter.ToString().Trim();
                 }
             }
             catch (Exception ex)
