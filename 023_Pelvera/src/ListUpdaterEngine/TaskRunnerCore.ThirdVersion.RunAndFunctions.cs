@@ -548,7 +548,7 @@ namespace ListUpdaterEngine
 
                                 IivfM = "";
                                 this.F0Iah.Rows.Add(GX4LWZ, IivfM, ex.Message);
-                                iWaWp = this.AppendMessage(u.ack(), ex.Message);
+                                rowErrors = this.AppendMessage(u.ack(), ex.Message);
                             }
 
                         }
@@ -563,24 +563,24 @@ namespace ListUpdaterEngine
 
 
                     }
-                    // iWaWp collects per-row errors from GetLookupValue or a failed function. It
+                    // rowErrors collects per-row errors from GetLookupValue or a failed function. It
                     // is cleared after each row is recorded, so one row's error never spills into
                     // the next row's status.
-                    if (string.IsNullOrEmpty(iWaWp))
+                    if (string.IsNullOrEmpty(rowErrors))
                     {
 
                         this.F0Iah.Rows.Add(GX4LWZ, IivfM, u.acl());
-                        iWaWp = "";
+                        rowErrors = "";
                     }
                     else
                     {
-                        this.F0Iah.Rows.Add(GX4LWZ, IivfM, iWaWp);
+                        this.F0Iah.Rows.Add(GX4LWZ, IivfM, rowErrors);
                         ListUpdaterEngine.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
                             u.ui(),
                             u.aci(),
-                            u.acj() + GX4LWZ + u.vz() + iWaWp
+                            u.acj() + GX4LWZ + u.vz() + rowErrors
                             );
-                        iWaWp = "";
+                        rowErrors = "";
                     }
 
 
@@ -598,10 +598,10 @@ namespace ListUpdaterEngine
 
 
 
-            // iWaWp was cleared at the end of the last row, so this only carries errors raised
+            // rowErrors was cleared at the end of the last row, so this only carries errors raised
             // after that point.
-            errorMessage = iWaWp;
-            iWaWp = string.Empty;
+            errorMessage = rowErrors;
+            rowErrors = string.Empty;
             return result.ToString();
         }
 
@@ -1101,13 +1101,13 @@ namespace ListUpdaterEngine
         private string GetLookupValue(string columnName, string suffix, System.Data.DataRow sourceRow)
         {
             // Returns an empty string when the row is null or the column is missing. In those
-            // cases iWaWp is set, so the caller records the error for this row.
+            // cases rowErrors is set, so the caller records the error for this row.
             string value = string.Empty;
             try
             {
                 if (sourceRow == null)
                 {
-                    iWaWp = u.aao();
+                    rowErrors = u.aao();
                 }
                 else
                 {
@@ -1120,7 +1120,7 @@ namespace ListUpdaterEngine
                    u.ut(),
                    u.aap(),
                    ex.Message);
-                iWaWp = u.aaq() + columnName + u.aar();
+                rowErrors = u.aaq() + columnName + u.aar();
 
             }
             return value;
