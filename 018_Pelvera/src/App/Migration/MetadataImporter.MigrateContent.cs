@@ -50,18 +50,18 @@ namespace App.Migration
                         // reported.
                         if (isMigrationDisabled)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                         }
                         // The item is skipped only when the rules left a non-empty reason in
-                        // N5FvlZ. The remote request is built either way, so the handler has to
+                        // skipReason. The remote request is built either way, so the handler has to
                         // read skipItem.
-                        skipItem = !string.IsNullOrEmpty(N5FvlZ);
+                        skipItem = !string.IsNullOrEmpty(skipReason);
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
                         if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                             skipItem = false;
                         }
                     }
@@ -84,7 +84,7 @@ namespace App.Migration
                     finally
                     {
                         request = null;
-                        N5FvlZ = string.Empty;
+                        skipReason = string.Empty;
                         skipItem = false;
                     }
             }
@@ -117,17 +117,17 @@ namespace App.Migration
                         ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), true, false);
                         if (isMigrationDisabled)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                         }
                         // The folder is skipped only when the rules left a non-empty reason in
-                        // N5FvlZ. The remote request is sent either way.
-                        skipFolder = !string.IsNullOrEmpty(N5FvlZ);
+                        // skipReason. The remote request is sent either way.
+                        skipFolder = !string.IsNullOrEmpty(skipReason);
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the folder still
                         // migrates.
                         if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                             skipFolder = false;
                         }
                     }
@@ -149,7 +149,7 @@ namespace App.Migration
                     finally
                     {
                         request = null;
-                        N5FvlZ = string.Empty;
+                        skipReason = string.Empty;
                     }
             }
         }
@@ -180,15 +180,15 @@ namespace App.Migration
                         ApplyMigrationRules(drRulData, FieldMappingSource.GetListFields(), false, false);
                         if (isMigrationDisabled)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                         }
-                        skipItem = !string.IsNullOrEmpty(N5FvlZ);
+                        skipItem = !string.IsNullOrEmpty(skipReason);
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
                         if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
-                            N5FvlZ = string.Empty;
+                            skipReason = string.Empty;
                             skipItem = false;
                         }
                     }
@@ -210,7 +210,7 @@ namespace App.Migration
                     finally
                     {
                         request = null;
-                        N5FvlZ = string.Empty;
+                        skipReason = string.Empty;
                         skipItem = false;
                     }
              }
