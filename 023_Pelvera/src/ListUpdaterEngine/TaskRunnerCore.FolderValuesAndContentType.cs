@@ -86,7 +86,7 @@ namespace ListUpdaterEngine
 
 						errorMessage = mm(item, field, sourceValue, out convertedValue);
 
-						yIXDe(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
+						CheckRequiredValue(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
 					}
 					catch (Exception ex)
 					{
@@ -281,7 +281,7 @@ namespace ListUpdaterEngine
 
 						// convertedValue and errorMessage come from the last lookup that was
 						// tried, even when none of them succeeded.
-						yIXDe(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
+						CheckRequiredValue(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
 					}
 					catch (Exception ex)
 					{
@@ -317,7 +317,7 @@ namespace ListUpdaterEngine
 
 			try
 			{
-				// gu is cleared first, so an unknown or null content type leaves it null; yIXDe
+				// gu is cleared first, so an unknown or null content type leaves it null; CheckRequiredValue
 				// then treats every field as part of the content type.
 				gu = null;
 
@@ -416,7 +416,7 @@ namespace ListUpdaterEngine
 			}
 		}
 
-		private void yIXDe(FieldDefinition field, string sourceValue, string convertedValue, string errorMessage, StringBuilder messages, ref bool hasMissingRequired)
+		private void CheckRequiredValue(FieldDefinition field, string sourceValue, string convertedValue, string errorMessage, StringBuilder messages, ref bool hasMissingRequired)
 		{
 			bool isContentTypeField = false;
 

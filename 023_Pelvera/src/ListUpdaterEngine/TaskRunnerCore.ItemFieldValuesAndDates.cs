@@ -13,7 +13,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Builds the combined field value text for item from the mapped columns, choosing bbk or
         /// bbj by useSecondaryColumns. It returns an empty string when nothing was produced or when
-        /// the whole pass failed, and hasErrors reports field errors collected by yIXDe.
+        /// the whole pass failed, and hasErrors reports field errors collected by CheckRequiredValue.
         /// </summary>
         private string BuildFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
@@ -99,7 +99,7 @@ namespace ListUpdaterEngine
                         string fieldError = string.Empty;
                         string fieldValue = string.Empty;
                         fieldValue = mm(item, field, sourceValue, out fieldError);
-                        yIXDe(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
+                        CheckRequiredValue(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
                     }
                     catch (Exception ex)
                     {
@@ -312,7 +312,7 @@ namespace ListUpdaterEngine
                             }
                         }
 
-                        yIXDe(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
+                        CheckRequiredValue(field, sourceValue, fieldError, fieldValue, values, ref hasErrors);
                     }
                     catch (Exception ex)
                     {

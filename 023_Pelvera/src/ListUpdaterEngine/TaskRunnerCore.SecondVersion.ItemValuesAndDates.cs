@@ -79,9 +79,9 @@ namespace ListUpdaterEngine
                         fieldInfo = string.Empty;
                         fieldValue = string.Empty;
                         fieldValue = ii(item, field, sourceColumn, out fieldInfo);
-                        // yIXDe appends to messages and may set updated. Both are shared across
+                        // CheckRequiredValue appends to messages and may set updated. Both are shared across
                         // the whole column loop.
-                        yIXDe(field, sourceColumn, fieldInfo, fieldValue, messages, ref updated);
+                        CheckRequiredValue(field, sourceColumn, fieldInfo, fieldValue, messages, ref updated);
                     }
                     catch (Exception ex)
                     {
@@ -294,7 +294,7 @@ namespace ListUpdaterEngine
                                 }
                             }
                         }
-                        yIXDe(field, sourceValue, fieldInfo, fieldValue, messages, ref updated);
+                        CheckRequiredValue(field, sourceValue, fieldInfo, fieldValue, messages, ref updated);
                     }
                     catch (Exception ex)
                     {

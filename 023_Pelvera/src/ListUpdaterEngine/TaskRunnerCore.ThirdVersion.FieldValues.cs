@@ -179,9 +179,9 @@ namespace ListUpdaterEngine
                                 error = this.ApplyFieldValue(item, field, mappedAccount, out resultValue);
                             }
                         }
-                        // yIXDe gets the last value tried, its converted result and the final
+                        // CheckRequiredValue gets the last value tried, its converted result and the final
                         // error. It appends to messages and may set hasErrors.
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {
@@ -262,7 +262,7 @@ namespace ListUpdaterEngine
                         resultValue = string.Empty;
                         error = string.Empty;
                         error = this.ApplyFieldValue(item, field, value, out resultValue);
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
                                 error = this.ApplyFieldValue(item, field, mappedAccount, out resultValue);
                             }
                         }
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {
@@ -830,7 +830,7 @@ namespace ListUpdaterEngine
 
                         // Messages are collected per field in column order. The caller receives
                         // them joined as one string.
-                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                        this.CheckRequiredValue(field, value, resultValue, error, messages, ref hasErrors);
                     }
                     catch (System.Exception ex)
                     {

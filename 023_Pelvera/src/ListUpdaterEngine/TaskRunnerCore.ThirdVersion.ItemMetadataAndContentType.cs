@@ -365,7 +365,7 @@ namespace ListUpdaterEngine {
         
         /// <summary>
         /// Fills the item's fields from one source row and returns the collected messages, or an
-        /// empty string. changed is set by yIXDe when any field is written.
+        /// empty string. changed is set by CheckRequiredValue when any field is written.
         /// </summary>
         private string UpdateMetadataFromRow(__n9571a7e38acef1757c493517.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
@@ -473,7 +473,7 @@ namespace ListUpdaterEngine {
                         error = this.jn(item, field, value, out fieldValue);
                         // When conversion fails and the mapping matches this column, the mapping's
                         // default is tried instead. A default equal to aiv means the field is
-                        // skipped outright, with no message and no yIXDe call.
+                        // skipped outright, with no message and no CheckRequiredValue call.
                         if (((string.IsNullOrEmpty(error) == false) 
                                     && (mapping != null)))
                         {
@@ -553,9 +553,9 @@ namespace ListUpdaterEngine {
                                 error = this.jn(item, field, mappedDomain, out fieldValue);
                             }
                         }
-                        // yIXDe gets the value that was last tried and the last error, so a mapped
+                        // CheckRequiredValue gets the value that was last tried and the last error, so a mapped
                         // user or domain is reported in place of the raw value.
-                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                        this.CheckRequiredValue(field, value, fieldValue, error, messages, ref changed);
                     }
                     catch (System.Exception ex)
                     {
@@ -640,7 +640,7 @@ namespace ListUpdaterEngine {
                         fieldValue = string.Empty;
                         error = string.Empty;
                         error = this.jn(item, field, value, out fieldValue);
-                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                        this.CheckRequiredValue(field, value, fieldValue, error, messages, ref changed);
                     }
                     catch (System.Exception ex)
                     {
@@ -804,7 +804,7 @@ namespace ListUpdaterEngine {
                                 error = this.jn(item, field, mappedDomain, out fieldValue);
                             }
                         }
-                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                        this.CheckRequiredValue(field, value, fieldValue, error, messages, ref changed);
                     }
                     catch (System.Exception ex)
                     {

@@ -89,9 +89,9 @@ namespace ListUpdaterEngine
                         string errorMessage = string.Empty;
                         errorMessage = jn(target, field, mappedValue, out resolvedValue);
                         
-                        // The result of jn, whether a value or an error, goes to yIXDe, which
+                        // The result of jn, whether a value or an error, goes to CheckRequiredValue, which
                         // appends to messages and may set hasError.
-                        yIXDe(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
+                        CheckRequiredValue(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
                     }
                     catch(Exception columnException)
                     {
@@ -253,12 +253,12 @@ namespace ListUpdaterEngine
                                     }
                                 }
                                 // With no matching domain, mappedAccount is empty and jn runs on
-                                // an empty string. Only this last error is passed on to yIXDe.
+                                // an empty string. Only this last error is passed on to CheckRequiredValue.
                                 errorMessage = jn(target, field, mappedAccount, out resolvedValue);
                             }
                         }
                         
-                        yIXDe(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
+                        CheckRequiredValue(field, mappedValue, resolvedValue, errorMessage, messages, ref hasError);
                     }
                     catch(Exception columnException)
                     {

@@ -721,7 +721,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         string message = la(file, field, value, out assignedValue, AssignMetadataFrom.LookUp);
 
-                        yIXDe(field, value, assignedValue, message, summary, ref hasChanges);
+                        CheckRequiredValue(field, value, assignedValue, message, summary, ref hasChanges);
                     }
 
                     catch (System.Exception ex)
@@ -771,7 +771,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         string message = la(listItem, field, value, out assignedValue, TaskRunnerCore.AssignMetadataFrom.LookUp);
 
-                        yIXDe(field, value, assignedValue, message, summary, ref hasChanges);
+                        CheckRequiredValue(field, value, assignedValue, message, summary, ref hasChanges);
                     }
                     catch (System.Exception ex)
                     {
@@ -1162,7 +1162,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 // A null column value is still recorded in the summary, with an
                                 // empty value and no message.
-                                yIXDe(field, value, assignedValue, message, summary, ref hasChanges);
+                                CheckRequiredValue(field, value, assignedValue, message, summary, ref hasChanges);
                             }
                         }
                     }
