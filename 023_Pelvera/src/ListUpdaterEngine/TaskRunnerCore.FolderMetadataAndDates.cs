@@ -463,7 +463,7 @@ namespace ListUpdaterEngine
 			}
 			if (!hf || yVWHu)
 			{
-				ZmeCY();
+				WriteItemResult();
 				eaBt();
 				return false;
 			}
@@ -476,7 +476,7 @@ namespace ListUpdaterEngine
 				jl = b.y.agm();
 				ResultRemarks = b.y.agn();
 				errorDetails = string.Empty;
-				ZmeCY();
+				WriteItemResult();
 				eaBt();
 				return false;
 			}

@@ -762,7 +762,7 @@ namespace ListUpdaterEngine
                                     ResultRemarks = "";
                                     jl = b.y.ark();
                                     ju++;
-                                    ZmeCY();
+                                    WriteItemResult();
                                     nk();
                                     continue;
                                 }
@@ -792,7 +792,7 @@ namespace ListUpdaterEngine
                                 jl = b.y.arm();
                                 ju++;
                                 nk();
-                                ZmeCY();
+                                WriteItemResult();
                                 continue;
                             }
                         }
@@ -807,7 +807,7 @@ namespace ListUpdaterEngine
                             jl = b.y.arm();
                             ju++;
                             nk();
-                            ZmeCY();
+                            WriteItemResult();
                             continue;
                         }
                         TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
@@ -828,7 +828,7 @@ namespace ListUpdaterEngine
                             ResultRemarks = b.y.aro();
                             jl = b.y.arp();
                             ju++;
-                            ZmeCY();
+                            WriteItemResult();
                             continue;
                         }
                         else if (gz == ItemActionOptions.CreateNew || gz == ItemActionOptions.UpdateOrCreate || gz == ItemActionOptions.OverwriteItem || bax)
@@ -865,7 +865,7 @@ namespace ListUpdaterEngine
                                     ResultNumber = -2;
                                     ResultRemarks = b.y.arq();
                                     jl = b.y.aqa();
-                                    ZmeCY();
+                                    WriteItemResult();
                                     newList.Dispose();
                                     newList = null;
                                     continue;
@@ -887,7 +887,7 @@ namespace ListUpdaterEngine
                         ResultNumber = -2;
                         ResultRemarks = b.y.aro();
                         jl = b.y.arr();
-                        ZmeCY();
+                        WriteItemResult();
                         continue;
                     }
 

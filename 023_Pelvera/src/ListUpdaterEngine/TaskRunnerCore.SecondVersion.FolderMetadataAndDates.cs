@@ -390,7 +390,7 @@ namespace ListUpdaterEngine
         
         /// <summary>
         /// Runs the whole preparation for one folder item. Returns false when the item must be
-        /// skipped; the skip paths call ZmeCY and eaBt before returning.
+        /// skipped; the skip paths call WriteItemResult and eaBt before returning.
         /// </summary>
         private System.Boolean PrepareFolderItem(__n9571a7e38acef1757c493517.LibraryFolder e)
         {
@@ -536,7 +536,7 @@ namespace ListUpdaterEngine
             // yVWHu forces a skip even when the rules allow import.
             if (((this.db == false) 
                         || (this.yVWHu == true))) {
-                this.ZmeCY();
+                this.WriteItemResult();
                 this.eaBt();
                 return false;
             }
@@ -550,7 +550,7 @@ namespace ListUpdaterEngine
                     this.ff = a.y.ack();
                     this.ResultRemarks = a.y.ali();
                     this.errorDetails = string.Empty;
-                    this.ZmeCY();
+                    this.WriteItemResult();
                     this.eaBt();
                     return false;
                 }

@@ -538,7 +538,7 @@ namespace ListUpdaterEngine
                                             ResultRemarks = "";
                                             ff = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
                                             fo++;
-                                            ZmeCY();
+                                            WriteItemResult();
                                             ji();
                                             continue;
                                         }
@@ -568,7 +568,7 @@ namespace ListUpdaterEngine
                                         ff = "Site or Folder not Found";
                                         fo++;
                                         ji();
-                                        ZmeCY();
+                                        WriteItemResult();
                                         continue;
                                     }
                             }
@@ -587,7 +587,7 @@ namespace ListUpdaterEngine
                                 ff = "Site or Folder not Found";                                
                                 fo++;
                                 ji();
-                                ZmeCY();
+                                WriteItemResult();
                                 continue;
                             }
                             // This call runs only on the path that succeeded. Every failure path
@@ -606,7 +606,7 @@ namespace ListUpdaterEngine
                                 ResultNumber = -700;
                                 ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
                                 ff = "Target Folder does not Exist For Deletion";
-                                ZmeCY();
+                                WriteItemResult();
                                 continue;
                             }
                             else if ((gx == ItemActionOptions.CreateNew || gx == ItemActionOptions.UpdateOrCreate  || gx == ItemActionOptions.OverwriteItem || axc) )
@@ -642,7 +642,7 @@ namespace ListUpdaterEngine
                                             ResultNumber = -2;
                                             ResultRemarks = "Unable to Create Folders along the Specified Path";
                                             ff = "Folders not Available in Path";
-                                            ZmeCY();                                           
+                                            WriteItemResult();                                           
                                             folder.Dispose();
                                             folder = null;
                                             continue;
@@ -666,7 +666,7 @@ namespace ListUpdaterEngine
                             ResultNumber = -2;
                             ResultRemarks = "Unable to create Folders on Destination because Action was set to Delete ";
                             ff = "Target Folder does not Exist For Deletion";
-                            ZmeCY();
+                            WriteItemResult();
                         }
                         else if (ProcessTargetObject(fl,fm))
                         {
@@ -920,7 +920,7 @@ namespace ListUpdaterEngine
 								ResultNumber = -2;
 								ResultRemarks = a.y.acz();
 								ff = "Folders not Available in Path";
-								ZmeCY();                        
+								WriteItemResult();                        
 								folder.Dispose();
 								folder = null;
 								return false;
@@ -1013,7 +1013,7 @@ namespace ListUpdaterEngine
                     ResultNumber = -702;
                     ResultRemarks = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
                     ff = "Folder not Available on Destination";
-                    ZmeCY();
+                    WriteItemResult();
                     eaBt();
                 }
             }

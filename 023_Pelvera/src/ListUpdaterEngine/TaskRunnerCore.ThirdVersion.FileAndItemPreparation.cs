@@ -739,7 +739,7 @@ namespace ListUpdaterEngine
                 // Progress is added only on this path and in HandleExistingFile. The empty-table
                 // return below does not add it.
                 awv += progress;
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -752,7 +752,7 @@ namespace ListUpdaterEngine
                 ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -920,7 +920,7 @@ namespace ListUpdaterEngine
                     ResultRemarks = kp(ResultRemarks, string.Concat(u.aeb(), approvalStatusError));
                 }
                 awv += progress;
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -931,7 +931,7 @@ namespace ListUpdaterEngine
                 ResultNumber = 20;
                 ha = u.adx();
                 ha += u.aou();
-                ZmeCY();
+                WriteItemResult();
                 eaBt();
                 return false;
             }
@@ -1001,7 +1001,7 @@ namespace ListUpdaterEngine
                                 {
                                     ResultRemarks = string.Concat(checkedOutMessage, u.aco(), ResultRemarks);
                                 }
-                                ZmeCY();
+                                WriteItemResult();
                                 awv += progress;
                                 eaBt();
                                 ef = true;
@@ -1029,7 +1029,7 @@ namespace ListUpdaterEngine
                                         ResultNumber = 2;
                                         ha = u.aop();
                                         hl++;
-                                        ZmeCY();
+                                        WriteItemResult();
                                         awv += progress;
                                         eaBt();
                                         return false;
@@ -1044,7 +1044,7 @@ namespace ListUpdaterEngine
                                     {
                                         ResultNumber = -4;
                                         ha = u.aor();
-                                        ZmeCY();
+                                        WriteItemResult();
                                         awv += progress;
                                         eaBt();
                                         ef = true;
@@ -1067,7 +1067,7 @@ namespace ListUpdaterEngine
                 {
                     ResultNumber = -4;
                     ha = u.aor();
-                    ZmeCY();
+                    WriteItemResult();
                     awv += progress;
                     eaBt();
                     ef = true;

@@ -80,7 +80,7 @@ namespace ListUpdaterEngine {
             {
                 this.ls(item);
                 // jc decides whether this item takes part at all. Items it rejects get no status,
-                // no counters beyond hj and no ZmeCY call.
+                // no counters beyond hj and no WriteItemResult call.
                 if (this.jc(item, itemName, isLibrary))
                 {
                     // 1 means processed. The failure paths below overwrite it with -800, so a
@@ -213,11 +213,11 @@ namespace ListUpdaterEngine {
                         }
                         this.ResultRemarks = (this.ResultRemarks + (u.aea() + this.fd));
                     }
-                    // ZmeCY is called only for real updates, so the updateItem false case produces
+                    // WriteItemResult is called only for real updates, so the updateItem false case produces
                     // no entry from this point.
                     if ((updateItem == true))
                     {
-                        this.ZmeCY();
+                        this.WriteItemResult();
                     }
                 }
             }
@@ -239,7 +239,7 @@ namespace ListUpdaterEngine {
                             this.ResultNumber = -800;
                             this.ha = u.ajc();
                             this.ResultRemarks = u.ajd();
-                            this.ZmeCY();
+                            this.WriteItemResult();
                         }
                     }
                     // With ReferenceOption set, processing stops after the first item in this
@@ -313,7 +313,7 @@ namespace ListUpdaterEngine {
                     this.ResultNumber = -800;
                     this.ha = u.ajc();
                     this.ResultRemarks = u.ajd();
-                    this.ZmeCY();
+                    this.WriteItemResult();
                 }
             }
             // The item is disposed here. Callers must not use it after this method returns true.

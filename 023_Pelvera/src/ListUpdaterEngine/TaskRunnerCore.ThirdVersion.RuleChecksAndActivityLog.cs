@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                 }
 
                 // The file is overwritten, not appended, and written as UTF-16. The header has
-                // eight columns, in the same order as the values written in ZmeCY and WriteFailureFileRow.
+                // eight columns, in the same order as the values written in WriteItemResult and WriteFailureFileRow.
                 gj = new StreamWriter(taskLogFolder + u.wx(), false, Encoding.Unicode);
                 gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
                             + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Writes the result of the current item to the progress file and records it as failed when it did not succeed.
         /// </summary>
-        private void ZmeCY()
+        private void WriteItemResult()
         {
             try
             {
@@ -968,7 +968,7 @@ namespace ListUpdaterEngine
         /// <param name="rulefailedString"></param>
         private void A0qkz(string sourceString, string col, string rulefailedString)
         {
-            // The value -5 is negative, so ZmeCY always treats this as a failure and writes it to
+            // The value -5 is negative, so WriteItemResult always treats this as a failure and writes it to
             // the failure file.
             ResultNumber = -5;
             hb = DateTime.Now;
@@ -989,7 +989,7 @@ namespace ListUpdaterEngine
                 ha = rulefailedString;
             }
 
-            ZmeCY();
+            WriteItemResult();
         }
 
         /// <summary>
@@ -1108,7 +1108,7 @@ namespace ListUpdaterEngine
                 if (exLibRow != null)
                 {
                     // The remark is set from ha, which after the loop holds the last failure text
-                    // or the text ZmeCY left.
+                    // or the text WriteItemResult left.
                     exLibRow.Remarks = ha;
                     exLibRow.AcceptChanges();
 
