@@ -129,7 +129,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                             }
                                         } catch (Exception e) {
                                             is_error = true;
-                                            ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqzadZ, e.Message);
+                                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqzadZ, e.Message);
                                         }
                                         finally {
                                             if (is_error) {
@@ -173,7 +173,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                     }
                                 } catch (Exception e) {
                                     is_error = true;
-                                    ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqycdZ, e.Message);
+                                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqycdZ, e.Message);
                                 }
                             }
                         } catch (Exception e) {
@@ -182,7 +182,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             sStatus = -7;
                             sErrorMessage = e.Message;
                             sStatusText = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqywdZ;
-                            ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
+                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
                         }
                     }
                 } else {
@@ -194,7 +194,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 sStatus = -7;
                 sErrorMessage = e.Message;
                 sStatusText = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyvdZ;
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwbdZ, e.Message);
             }
             finally {
                 // is_folder_import_error still being true means no copy call finished. While the
@@ -216,7 +216,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // error text and version of this item.
                 update_log_header();
                 if (forcesuspendreqqueted) {
-                    ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyYdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwcdZ, s_list.__na125081a0ea7a5c88b26f709(), __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.wt);
+                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyYdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwcdZ, s_list.__na125081a0ea7a5c88b26f709(), __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.wt);
                 }
                 // sTargetItem is a field that ProceedCopyingItem fills. It is disposed and cleared
                 // here so that the next item never sees this item's target.
@@ -241,7 +241,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ, e.Message);
             }
             return arg_settings;
         }
@@ -259,7 +259,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwfaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwfaZ, e.Message);
             }
             return arg_settings;
         }
@@ -277,7 +277,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwhaZ, e.Message);
             }
             return sTargetList;
         }
@@ -372,7 +372,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     MigrateAttachmentsFromReferenceFile(sTargetItem);
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqygbZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqygbZ, e.Message);
             }
         }
         /// <summary>
@@ -395,7 +395,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjaZ, e.Message);
             }
         }
         /// <summary>
@@ -416,7 +416,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     break;
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyqdZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyqdZ, e.Message);
             }
             return true;
         }
@@ -463,10 +463,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 // and a reference message naming the list is built for the log.
                 if (string.IsNullOrEmpty(sSourceColumnName)) {
                     sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlbZ + sSourceList.__nc70b9b68fafe49b265fd7b7b().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwqbZ;
-                    ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, sErrorMessage, sSourceList.__n44743630dc4ac83e8f128480().ToString());
+                    ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, sErrorMessage, sSourceList.__n44743630dc4ac83e8f128480().ToString());
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwpaZ, e.Message);
             }
         }
         /// <summary>
@@ -505,12 +505,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                     if (string.IsNullOrEmpty(sSourceColumnName)) {
                         sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwjbZ + sSourceList.__na125081a0ea7a5c88b26f709() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwibZ;
-                        ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.__na125081a0ea7a5c88b26f709(), sSourceList.__nc70b9b68fafe49b265fd7b7b().ToString());
+                        ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwmaZ, sSourceList.__na125081a0ea7a5c88b26f709(), sSourceList.__nc70b9b68fafe49b265fd7b7b().ToString());
                     }
                 }
             } catch (Exception e) {
                 sSourceColumnName = "";
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkaZ, e.Message);
             }
         }
         /// <summary>
@@ -569,7 +569,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sColumnValue = "";
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
             }
         }
         /// <summary>
@@ -616,7 +616,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sColumnValue = "";
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwlaZ, e.Message);
             }
         }
         /// <summary>
@@ -637,7 +637,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sTargetItemColumn = null;
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkbZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwkbZ, e.Message);
             }
         }
         /// <summary>
@@ -656,7 +656,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 sTargetItemColItem = null;
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwwbZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwwbZ, e.Message);
             }
         }
         /// <summary>
@@ -698,7 +698,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             item_contentdata = spfile.__n0f3305955420f1db4e7d83b2();
                         } catch (Exception e) {
                             bskip_sharepoint_attachments = true;
-                            ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
+                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
                         }
                     } else if (typeof(r61hVZ.__n756cad307ad31af100b55407).Equals(spitemad.GetType())) {
                         spversion_f = spitemad as r61hVZ.__n756cad307ad31af100b55407;
@@ -722,7 +722,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             item_contentdata = spversion_f.__n0f3305955420f1db4e7d83b2();
                         } catch (Exception e) {
                             bskip_sharepoint_attachments = true;
-                            ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ, e.Message);
+                            ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ, e.Message);
                         }
                     } else {
                         item_contentdata = null;
@@ -760,7 +760,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                 }
             } catch (Exception e) {
                 back = false;
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyXdZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwybZ, e.Message);
                 sStatus = -1;
                 sStatusText = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxpfZ;
                 sErrorMessage = e.Message;
@@ -803,7 +803,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     }
                 }
             } catch (Exception e) {
-                ErrorLog.hQnQA().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyObZ, e.Message);
+                ErrorLog.GetInstance().WriteToLog(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyidZ, __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqyObZ, e.Message);
             }
             return dest_path;
         }
