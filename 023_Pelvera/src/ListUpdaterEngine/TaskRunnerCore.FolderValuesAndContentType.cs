@@ -49,7 +49,7 @@ namespace ListUpdaterEngine
 						// system names, when already handled for this item, or when mn reports
 						// them as excluded; processedFields keeps a field that several columns map
 						// to from being validated twice.
-						field = gs.lzLcFZ[column];
+						field = gs.FieldsByColumn[column];
 						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.acb(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0
@@ -135,7 +135,7 @@ namespace ListUpdaterEngine
 					try
 					{
 						field = null;
-						field = gs.lzLcFZ[column];
+						field = gs.FieldsByColumn[column];
 
 						// Same skip rules as tgfWZ, except that a column must always be listed in
 						// HCi25 to be processed here.

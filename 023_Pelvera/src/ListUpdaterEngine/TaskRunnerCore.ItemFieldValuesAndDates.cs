@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                     // columns are still processed.
                     try
                     {
-                        field = gs.lzLcFZ[column];
+                        field = gs.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;
@@ -164,7 +164,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = gs.lzLcFZ[column];
+                        field = gs.FieldsByColumn[column];
                         if (field == null)
                         {
                             continue;

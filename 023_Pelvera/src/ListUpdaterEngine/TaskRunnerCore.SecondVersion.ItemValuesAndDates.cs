@@ -47,7 +47,7 @@ namespace ListUpdaterEngine
                         // A column is skipped when it has no field, when the field matches one of
                         // the listed names, when the field was already handled, when ij rejects
                         // it, or, in the um mode, when the column is not in gn.
-                        field = gq.lzLcFZ[column];
+                        field = gq.FieldsByColumn[column];
                         if (field == null ||
                             string.Compare(a.y.aek(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||
                             string.Compare(a.y.Σ(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0 ||
@@ -150,7 +150,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = gq.lzLcFZ[column];
+                        field = gq.FieldsByColumn[column];
                         // The same skip rules as the plain pass, except the column must be in
                         // HCi25 in every mode.
                         if (field == null ||

@@ -31,7 +31,7 @@ namespace ListUpdaterEngine
                     field = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         // A column is skipped when it has no field, when the field matches one of
                         // the fixed names checked here, when its field was already filled by an
                         // earlier column, or when jl excludes it. With several columns bound to
@@ -236,7 +236,7 @@ namespace ListUpdaterEngine
                     field = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         // Same skip rules as the other builders, except that with ZLQ3L equal to
                         // u.ua() the column name must be listed in fn.
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))
@@ -312,7 +312,7 @@ namespace ListUpdaterEngine
                     mapping = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || !HCi25.Contains(column.ColumnName))
                         {
                             continue;
@@ -708,7 +708,7 @@ namespace ListUpdaterEngine
                     mapping = null;
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         // field is not reset per column. If the lookup throws, the catch below
                         // logs the exception with no further effect.
                         if (field == null || string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.GetInternalName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fm.Contains(column))

@@ -397,7 +397,7 @@ namespace ListUpdaterEngine {
                     try
                     {
                         field = null;
-                        field = this.fp.lzLcFZ[column];
+                        field = this.fp.FieldsByColumn[column];
                         // Columns are skipped when they have no field, match either of the two
                         // excluded internal names, or have one of the excluded field types. They
                         // are also skipped when their field was already handled or
@@ -604,7 +604,7 @@ namespace ListUpdaterEngine {
                     try
                     {
                         field = null;
-                        field = this.fp.lzLcFZ[column];
+                        field = this.fp.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
@@ -693,7 +693,7 @@ namespace ListUpdaterEngine {
                     try
                     {
                         field = null;
-                        field = this.fp.lzLcFZ[column];
+                        field = this.fp.FieldsByColumn[column];
                         if ((field == null) 
                                     || (string.Compare(u.vp(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
                                     || (string.Compare(u.vo(), field.GetDisplayName(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 

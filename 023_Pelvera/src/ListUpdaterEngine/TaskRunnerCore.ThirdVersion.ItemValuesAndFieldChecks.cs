@@ -46,7 +46,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         
                         // Columns are skipped when they have no mapped field, when the field
                         // matches one of the listed internal names or types, when the field was
@@ -147,7 +147,7 @@ namespace ListUpdaterEngine
                 {
                     try
                     {
-                        field = fp.lzLcFZ[column];
+                        field = fp.FieldsByColumn[column];
                         
                         if(field == null ||
                             string.Compare(u.vp(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0 ||

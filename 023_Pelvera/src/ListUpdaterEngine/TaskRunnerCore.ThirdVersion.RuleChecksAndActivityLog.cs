@@ -1064,12 +1064,12 @@ namespace ListUpdaterEngine
 
                     if (fp != null)
                     {
-                        foreach (DataColumn item in fp.lzLcFZ.Keys)
+                        foreach (DataColumn item in fp.FieldsByColumn.Keys)
                         {
                             __n9571a7e38acef1757c493517.RemoteListField cabitem = null;
                             try
                             {
-                                cabitem = fp.lzLcFZ[item];
+                                cabitem = fp.FieldsByColumn[item];
                                 if (cabitem != null)
                                 {
                                     _associatedFieldTable.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.GetDisplayName(), cabitem.GetFieldTypeName(), true, cabitem.IsValueRequired(), 1);
