@@ -230,7 +230,7 @@ namespace ListUpdaterEngine
 					});
 				}
 				// Each of the two passes below runs only when at least one mapped column in hd has
-				// the matching type name; tgfWZ and Y3zlt then append any errors to the same
+				// the matching type name; PreProcessData and Y3zlt then append any errors to the same
 				// MetadataValidationMessage.
 				bool flag = false;
 				if (hd != null)
@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
 				if (flag)
 				{
 					string value2 = string.Empty;
-					value2 = tgfWZ(e, it, out hh);
+					value2 = PreProcessData(e, it, out hh);
 					MetadataValidationMessage = lf(MetadataValidationMessage, value2);
 					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}

@@ -26,7 +26,7 @@ namespace ListUpdaterEngine
 {
 	public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
 	{
-		private string tgfWZ(ListItemData item, DataRow row, out bool hasMissingRequired)
+		private string PreProcessData(ListItemData item, DataRow row, out bool hasMissingRequired)
 		{
 			StringBuilder messages = new StringBuilder();
 			hasMissingRequired = false;
@@ -137,7 +137,7 @@ namespace ListUpdaterEngine
 						field = null;
 						field = gs.FieldsByColumn[column];
 
-						// Same skip rules as tgfWZ, except that a column must always be listed in
+						// Same skip rules as PreProcessData, except that a column must always be listed in
 						// HCi25 to be processed here.
 						if (field == null || string.Compare(b.y.aae(), field.GetDisplayName(), true, CultureInfo.InvariantCulture) == 0
 							|| string.Compare(b.y.и(), field.GetInternalName(), true, CultureInfo.InvariantCulture) == 0

@@ -267,7 +267,7 @@ namespace ListUpdaterEngine
                     System.Boolean firstColumnTypeFound = false;
                     if ((null != this.cz))
                     {
-                        // tgfWZ runs only if at least one mapped column has the first type. The
+                        // PreProcessData runs only if at least one mapped column has the first type. The
                         // loop stops at the first match.
                         foreach (Pelvera.DocKIT.Controls.MappingColumns mappedColumn in this.cz.ColumnMapping.Columns)
                         {
@@ -281,7 +281,7 @@ namespace ListUpdaterEngine
                     if ((firstColumnTypeFound == true))
                     {
                         // This is called even when en is null, when no source row matched.
-                        firstColumnMessage = tgfWZ(e, this.en, out this.dd);
+                        firstColumnMessage = PreProcessData(e, this.en, out this.dd);
                         this.MetadataValidationMessage = jv(this.MetadataValidationMessage, firstColumnMessage);
                         this.ubryP = ((this.ubryP 
                                     || (this.MetadataValidationMessage != string.Empty)));
