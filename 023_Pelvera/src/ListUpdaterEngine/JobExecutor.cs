@@ -428,7 +428,7 @@ namespace ListUpdaterEngine
                         StringCollection knownValues = this.fp.awe[field];
                         foreach (string value in TextUtilities.__n66bd94bb5555c071efd6c080.disuv(choiceValues))
                         {
-                            if (!(string.IsNullOrEmpty(value.Trim()) || this.HNcDK(knownValues, value)))
+                            if (!(string.IsNullOrEmpty(value.Trim()) || this.ContainsIgnoringCase(knownValues, value)))
                             {
                                 knownValues.Add(value.Trim());
                             }

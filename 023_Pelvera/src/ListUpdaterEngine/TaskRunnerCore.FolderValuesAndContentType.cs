@@ -444,7 +444,7 @@ namespace ListUpdaterEngine
 
 					foreach (string value in values)
 					{
-						if (!string.IsNullOrEmpty(value.Trim()) && !HNcDK(existingValues, value))
+						if (!string.IsNullOrEmpty(value.Trim()) && !ContainsIgnoringCase(existingValues, value))
 						{
 							existingValues.Add(value.Trim());
 						}
@@ -510,7 +510,7 @@ namespace ListUpdaterEngine
 			}
 		}
 
-		private bool HNcDK(StringCollection values, string value)
+		private bool ContainsIgnoringCase(StringCollection values, string value)
 		{
 			bool found = false;
 			value = value.Trim();
