@@ -461,7 +461,7 @@ namespace ListUpdaterEngine
 				ResultRemarks = ResultRemarks + b.y.agl() + MetadataValidationMessage;
 				ne(it, MetadataValidationMessage);
 			}
-			if (!hf || yVWHu)
+			if (!hf || HasBlockingWarnings)
 			{
 				WriteItemResult();
 				eaBt();

@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
 			return message;
 		}
 
-		private bool yVWHu
+		private bool HasBlockingWarnings
 		{
 			get
 			{

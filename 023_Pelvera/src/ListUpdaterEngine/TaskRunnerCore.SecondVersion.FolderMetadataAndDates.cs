@@ -533,9 +533,9 @@ namespace ListUpdaterEngine
                 this.ResultRemarks = (this.ResultRemarks + (a.y.alh() + this.MetadataValidationMessage));
                 jc(this.en, this.MetadataValidationMessage);
             }
-            // yVWHu forces a skip even when the rules allow import.
+            // HasBlockingWarnings forces a skip even when the rules allow import.
             if (((this.db == false) 
-                        || (this.yVWHu == true))) {
+                        || (this.HasBlockingWarnings == true))) {
                 this.WriteItemResult();
                 this.eaBt();
                 return false;
