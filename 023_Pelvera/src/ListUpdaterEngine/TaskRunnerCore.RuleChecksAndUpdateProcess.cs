@@ -196,7 +196,7 @@ namespace ListUpdaterEngine
             ha = FolderDeleteOption.None;
             yHLRAZ = true;
             B7msN = string.Empty;
-            rRgYy = string.Empty;
+            fileLocation = string.Empty;
             umLokZ = true;
             createdDate = DateTime.Now;
             createdDateUtc = DateTime.MinValue;
@@ -391,7 +391,7 @@ namespace ListUpdaterEngine
                     kg = false;
                     ji = rowIndex;
 
-                    rRgYy = string.Empty;
+                    fileLocation = string.Empty;
                     B7msN = string.Empty;
 
                     if (ZLQ3L == b.y.aec())
@@ -409,7 +409,7 @@ namespace ListUpdaterEngine
                             }
                             if (dr.Table.Columns.IndexOf(b.y.Ј()) != -1)
                             {
-                                rRgYy = (DBNull.Value.Equals(dr[b.y.Ј()]) ? "" : dr[b.y.Ј()].ToString());
+                                fileLocation = (DBNull.Value.Equals(dr[b.y.Ј()]) ? "" : dr[b.y.Ј()].ToString());
                             }
 
                             if (gn.Metadata.ReferenceOption)

@@ -102,7 +102,7 @@ namespace ListUpdaterEngine
                         // Records which row is being worked, for the progress and status calls
                         // further down.
                         fc = rowIndex;
-                        rRgYy = string.Empty;
+                        fileLocation = string.Empty;
                         B7msN = string.Empty;
                         
                         if ((ZLQ3L == a.y.um())) 
@@ -121,7 +121,7 @@ namespace ListUpdaterEngine
                                     }
                                     if (row.Table.Columns.IndexOf("FileLoc") != -1)
                                     {
-                                        rRgYy = (DBNull.Value.Equals(row["FileLoc"])) ? "" : row["FileLoc"].ToString();
+                                        fileLocation = (DBNull.Value.Equals(row["FileLoc"])) ? "" : row["FileLoc"].ToString();
                                     }
 
                                     // The reference value is read only when the reference option
@@ -907,11 +907,11 @@ namespace ListUpdaterEngine
 					// FileLoc is relative to the resolved folder and is joined on with "/". A
 					// missing subfolder is always created here, without checking
 					// CreateUnavailableFolders.
-					if (!string.IsNullOrEmpty(rRgYy))
+					if (!string.IsNullOrEmpty(fileLocation))
 					{
 						String subFolderUrl = string.Empty;
 
-						subFolderUrl = string.Concat(folder.RelativeUrl, "/", rRgYy);                               
+						subFolderUrl = string.Concat(folder.RelativeUrl, "/", fileLocation);                               
 						folder = gp.Ifpm9(subFolderUrl);
 						if ((!folder.__ncaf97de34d89f8a7e0b0c006()))
 						{
