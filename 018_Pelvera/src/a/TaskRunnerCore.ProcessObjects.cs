@@ -537,7 +537,7 @@ namespace a
                             handledItemCount++;
                             lb++;
 
-                            uODUA = false;
+                            newVersionAccepted = false;
                             ep = bo.cey();
                             XPmaEZ = sourceFile.AbsoluteUrl;
                             er = sourceFile.ContainingList.AbsoluteUrl;

@@ -182,9 +182,9 @@ namespace App.Migration
                     kn = true;
 
                 // NewVersions mode uploads only when the source was modified later than the
-                // target, or when its version number is higher. uODUA remembers a positive
+                // target, or when its version number is higher. newVersionAccepted remembers a positive
                 // decision so that later versions of the same item skip this test.
-                if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions && !uODUA)
+                if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions && !newVersionAccepted)
                 {
                     bool isNewerVersion = false;
                     targetFile.__nb51a80b70327edd44be69cbd().ToString();
@@ -206,7 +206,7 @@ namespace App.Migration
                     // A strictly later modified date wins on its own. Equal dates fall back to the
                     // version comparison.
                     shouldUpload = System.DateTime.Compare(itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8()) > 0 ? true : isNewerVersion;
-                    uODUA = shouldUpload;
+                    newVersionAccepted = shouldUpload;
                     Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmh(), itemModified, targetFile.__nd0fc033fe0615cbd05cb88c8(), isNewerVersion);
                 }
                 else if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.PrependOrAppend)
@@ -295,7 +295,7 @@ namespace App.Migration
                         oJu9V();
                     }
 
-                    uODUA = shouldUpload;
+                    newVersionAccepted = shouldUpload;
                 }
 
                 // This path runs only for published items when the request-manager level is above
