@@ -20,12 +20,12 @@ namespace Pelvera.XPlica.Exporting.Model
         }
 
         /// <summary>GetSourceConnection: these settings are read from their XML file and open no connection (null).</summary>
-        public IDisposable Mr5LDZ()
+        public IDisposable GetSourceConnection()
         {
             return null;
         }
 
-        /// <summary>GetDestinationConnection: as Mr5LDZ, no connection is open (null).</summary>
+        /// <summary>GetDestinationConnection: as GetSourceConnection, no connection is open (null).</summary>
         public IDisposable DestinationConnection()
         {
             return null;

@@ -88,8 +88,8 @@ Public Class TaskFolderService
          End If
 
          If (ltaskSettings IsNot Nothing) Then
-            If ltaskSettings.Mr5LDZ() IsNot Nothing Then
-               ltaskSettings.Mr5LDZ().Dispose()
+            If ltaskSettings.GetSourceConnection() IsNot Nothing Then
+               ltaskSettings.GetSourceConnection().Dispose()
             End If
             If ltaskSettings.DestinationConnection() IsNot Nothing Then
                ltaskSettings.DestinationConnection().Dispose()
@@ -144,8 +144,8 @@ Public Class TaskFolderService
                      If lTask.DestinationConnection() IsNot Nothing Then
                         lTask.DestinationConnection().Dispose()
                      End If
-                     If lTask.Mr5LDZ() IsNot Nothing Then
-                        lTask.Mr5LDZ().Dispose()
+                     If lTask.GetSourceConnection() IsNot Nothing Then
+                        lTask.GetSourceConnection().Dispose()
                      End If
 
                      If lTask.DestinationConnection() IsNot Nothing Then
@@ -208,8 +208,8 @@ Public Class TaskFolderService
 
                Finally
                   If (lTask IsNot Nothing) Then
-                     If lTask.Mr5LDZ() IsNot Nothing Then
-                        lTask.Mr5LDZ().Dispose()
+                     If lTask.GetSourceConnection() IsNot Nothing Then
+                        lTask.GetSourceConnection().Dispose()
                      End If
                      If lTask.DestinationConnection() IsNot Nothing Then
                         lTask.DestinationConnection().Dispose()
@@ -324,8 +324,8 @@ Public Class TaskFolderService
                   Continue For
                Finally
                   If (lTask IsNot Nothing) Then
-                     If lTask.Mr5LDZ() IsNot Nothing Then
-                        lTask.Mr5LDZ().Dispose()
+                     If lTask.GetSourceConnection() IsNot Nothing Then
+                        lTask.GetSourceConnection().Dispose()
                      End If
                      If lTask.DestinationConnection() IsNot Nothing Then
                         lTask.DestinationConnection().Dispose()
