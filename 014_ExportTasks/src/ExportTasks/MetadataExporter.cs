@@ -39,12 +39,12 @@ namespace ExportTasks
 				// one URL map to the same row.
 				string text3 = HttpUtility.UrlDecode(uri.AbsoluteUri);
 				IList<ExportApi.ExportContext2> list = await currentList.GetListFields();
-				DataRow dataRow = yd.csb.Rows.Find(text3);
+				DataRow dataRow = yd.ListTable.Rows.Find(text3);
 				// Column, field and missing-field rows are added only the first time a URL is
-				// seen. Later runs refresh only the csb row, so detail rows are never duplicated.
+				// seen. Later runs refresh only the ListTable row, so detail rows are never duplicated.
 				if (dataRow == null)
 				{
-					yd.csb.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
+					yd.ListTable.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
 					// With None, no csc rows are added, but ViewTable still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
@@ -125,7 +125,7 @@ namespace ExportTasks
 							}
 						}
 					}
-					yd.csb.AcceptChanges();
+					yd.ListTable.AcceptChanges();
 					yd.csc.AcceptChanges();
 					yd.csd.AcceptChanges();
 					yd.ViewTable.AcceptChanges();
@@ -145,7 +145,7 @@ namespace ExportTasks
 						true,
 						string.Empty
 					};
-					yd.csb.AcceptChanges();
+					yd.ListTable.AcceptChanges();
 				}
 			}
 			catch (Exception ex)
