@@ -106,7 +106,7 @@ namespace ExportTasks
 						yd.ViewTable.Rows.Add(text3, item9.GetDisplayName(), item9.GetFieldTypeName());
 					}
 					// Each configured filter field with no list field of the same display name
-					// (ignoring case) is recorded in cse.
+					// (ignoring case) is recorded in ExtraTable.
 					if (SharePointListExporter.TaskSettings.ListRuleSettings.ApplyExportCondition)
 					{
 						foreach (FieldNameCollection current2 in SharePointListExporter.TaskSettings.FieldNameCollection)
@@ -121,7 +121,7 @@ namespace ExportTasks
 							}
 							if (!flag)
 							{
-								yd.cse.Rows.Add(text3, current2.DisplayName, current2.FieldType, StringTable.ReadText297());
+								yd.ExtraTable.Rows.Add(text3, current2.DisplayName, current2.FieldType, StringTable.ReadText297());
 							}
 						}
 					}
@@ -129,7 +129,7 @@ namespace ExportTasks
 					yd.csc.AcceptChanges();
 					yd.csd.AcceptChanges();
 					yd.ViewTable.AcceptChanges();
-					yd.cse.AcceptChanges();
+					yd.ExtraTable.AcceptChanges();
 				}
 				else
 				{
