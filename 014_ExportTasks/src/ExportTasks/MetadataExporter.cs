@@ -165,7 +165,7 @@ namespace ExportTasks
 				{
 					// The XML is written in UTF-16 (Encoding.Unicode).
 					XmlWriter w = new XmlTextWriter(stream, Encoding.Unicode);
-					yd.csa.WriteXml(w);
+					yd.MetadataSet.WriteXml(w);
 				}
 			}
 			catch (Exception ex)
