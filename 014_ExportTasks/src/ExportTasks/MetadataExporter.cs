@@ -45,7 +45,7 @@ namespace ExportTasks
 				if (dataRow == null)
 				{
 					yd.ListTable.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
-					// With None, no csc rows are added, but ViewTable still gets a row for every
+					// With None, no ColumnTable rows are added, but ViewTable still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
 					{
@@ -56,7 +56,7 @@ namespace ExportTasks
 						default:
 							foreach (ExportApi.ExportContext2 item5 in list)
 							{
-								yd.csc.Rows.Add(text3, item5.GetDisplayName(), item5.GetFieldTypeName(), true);
+								yd.ColumnTable.Rows.Add(text3, item5.GetDisplayName(), item5.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.SelectedColumns:
@@ -68,11 +68,11 @@ namespace ExportTasks
 							{
 								if (item6 is null)
 								{
-									yd.csc.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
+									yd.ColumnTable.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
 								}
 								else
 								{
-									yd.csc.Rows.Add(text3, item6.GetDisplayName(), item6.GetFieldTypeName(), true);
+									yd.ColumnTable.Rows.Add(text3, item6.GetDisplayName(), item6.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -83,7 +83,7 @@ namespace ExportTasks
 							where !x.IsFieldHidden() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
-								yd.csc.Rows.Add(text3, item7.GetDisplayName(), item7.GetFieldTypeName(), true);
+								yd.ColumnTable.Rows.Add(text3, item7.GetDisplayName(), item7.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.CustomColumns:
@@ -91,11 +91,11 @@ namespace ExportTasks
 							{
 								if (!item8.IsColumnHidden() && (!(item8.GetFieldTypeName() != StringTable.ReadText290()) || !item8.IsFromBaseType()))
 								{
-									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
+									yd.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 								else if (string.Equals(item8.GetInternalName(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									yd.csc.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
+									yd.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -126,7 +126,7 @@ namespace ExportTasks
 						}
 					}
 					yd.ListTable.AcceptChanges();
-					yd.csc.AcceptChanges();
+					yd.ColumnTable.AcceptChanges();
 					yd.csd.AcceptChanges();
 					yd.ViewTable.AcceptChanges();
 					yd.ExtraTable.AcceptChanges();
