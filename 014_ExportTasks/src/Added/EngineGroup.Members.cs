@@ -5,7 +5,7 @@
 //   TargetResolver, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
 //   RecordQueue, SecondaryQueue          -> the record processor (resolved targets that are only counted)
-//   MetadataSet/ListTable/ColumnTable/csd/ViewTable/ExtraTable    -> the metadata data set and its list, column, flag, view and extra tables
+//   MetadataSet/ListTable/ColumnTable/FlagTable/ViewTable/ExtraTable    -> the metadata data set and its list, column, flag, view and extra tables
 //   csf/SummaryTable/ListResultRows            -> the result data set and its summary and list tables
 //   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; AccountDomain -> the run's account
 using System;
@@ -38,7 +38,7 @@ namespace ExportTasks
 
         internal DataTable ColumnTable => columnMetadataTable;
 
-        internal DataTable csd => flagMetadataTable;
+        internal DataTable FlagTable => flagMetadataTable;
 
         internal DataTable ViewTable => viewMetadataTable;
 

@@ -127,7 +127,7 @@ namespace ExportTasks
 					}
 					yd.ListTable.AcceptChanges();
 					yd.ColumnTable.AcceptChanges();
-					yd.csd.AcceptChanges();
+					yd.FlagTable.AcceptChanges();
 					yd.ViewTable.AcceptChanges();
 					yd.ExtraTable.AcceptChanges();
 				}
