@@ -6,7 +6,7 @@
 //   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
 //   RecordQueue, SecondaryQueue          -> the record processor (resolved targets that are only counted)
 //   MetadataSet/ListTable/ColumnTable/FlagTable/ViewTable/ExtraTable    -> the metadata data set and its list, column, flag, view and extra tables
-//   csf/SummaryTable/ListResultRows            -> the result data set and its summary and list tables
+//   ResultSet/SummaryTable/ListResultRows            -> the result data set and its summary and list tables
 //   ActivityFolderPath                       -> the activity folder; csg -> CanContinue; AccountDomain -> the run's account
 using System;
 using System.Collections.Concurrent;
@@ -44,7 +44,7 @@ namespace ExportTasks
 
         internal DataTable ExtraTable => extraMetadataTable;
 
-        internal DataSet csf => resultDataSet;
+        internal DataSet ResultSet => resultDataSet;
 
         internal DataTable SummaryTable => resultSummaryTable;
 

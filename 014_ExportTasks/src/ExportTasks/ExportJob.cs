@@ -109,8 +109,8 @@ namespace ExportTasks
 					};
 				}
 				xb.ListResultRows.AcceptChanges();
-				// csf is accepted as well because WriteDataSetToFile serialises csf.
-				xb.csf.AcceptChanges();
+				// ResultSet is accepted as well because WriteDataSetToFile serialises ResultSet.
+				xb.ResultSet.AcceptChanges();
 			}
 			catch (Exception ex)
 			{
@@ -126,7 +126,7 @@ namespace ExportTasks
 				// previous content is replaced.
 				using (FileStream fileStream = new FileStream(path, File.Exists(path) ? FileMode.Truncate : FileMode.Create, FileAccess.Write))
 				{
-					xb.csf.WriteXml(fileStream);
+					xb.ResultSet.WriteXml(fileStream);
 				}
 			}
 			catch (Exception ex)
