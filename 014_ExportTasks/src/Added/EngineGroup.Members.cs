@@ -139,7 +139,7 @@ namespace ExportTasks
 
     internal partial class ExportJob
     {
-        private readonly SharePointListExporter xb;
+        private readonly SharePointListExporter owningExporter;
     }
 
     internal partial class ExportContext

@@ -10,7 +10,7 @@ namespace ExportTasks
 		internal ExportContext2 State;
 		internal ExportJob(SharePointListExporter exporter)
 		{
-			xb = exporter;
+			owningExporter = exporter;
 		}
 		/// <summary>
 		/// The order matters. The settings row is written first and awaited, then the list row, and
@@ -37,7 +37,7 @@ namespace ExportTasks
 					// that same row instead of adding another one.
 					if (State.SettingsRow == null)
 					{
-						State.SettingsRow = xb.SummaryTable.Rows.Add(State.SessionId, State.IsIncluded, xb.AccountDomain, StringTable.Χ(), State.Owner);
+						State.SettingsRow = owningExporter.SummaryTable.Rows.Add(State.SessionId, State.IsIncluded, owningExporter.AccountDomain, StringTable.Χ(), State.Owner);
 					}
 					else
 					{
@@ -47,12 +47,12 @@ namespace ExportTasks
 						{
 							State.SessionId,
 							State.IsIncluded,
-							xb.AccountDomain,
+							owningExporter.AccountDomain,
 							StringTable.Χ(),
 							State.Owner
 						};
 					}
-					xb.SummaryTable.AcceptChanges();
+					owningExporter.SummaryTable.AcceptChanges();
 				}
 				catch (Exception ex)
 				{
@@ -71,7 +71,7 @@ namespace ExportTasks
 				{
 					// The URL is stored lower-cased, so URLs that differ only by letter case
 					// produce the same value.
-					State.ListRow = xb.ListResultRows.Rows.Add(State.ListIndex, State.ListUrl.ToLower(), State.ListTitle, State.ListName, State.ListType, State.ListViews, State.CreatedTicks, State.EndedTicks, State.ViewCount, State.FieldCount, State.RowCount, State.ItemTotal, State.PageCount, State.ErrorCount, State.SkippedCount, State.ColumnCount, State.FolderCount, State.DepthLevel, State.Revision, State.ExportOrder, State.Summary, State.Notes, State.Result, State.Comment);
+					State.ListRow = owningExporter.ListResultRows.Rows.Add(State.ListIndex, State.ListUrl.ToLower(), State.ListTitle, State.ListName, State.ListType, State.ListViews, State.CreatedTicks, State.EndedTicks, State.ViewCount, State.FieldCount, State.RowCount, State.ItemTotal, State.PageCount, State.ErrorCount, State.SkippedCount, State.ColumnCount, State.FolderCount, State.DepthLevel, State.Revision, State.ExportOrder, State.Summary, State.Notes, State.Result, State.Comment);
 					// SavedListName and OutputName are set only when the row is first created,
 					// never on later updates.
 					State.SavedListName = State.ListName;
@@ -108,9 +108,9 @@ namespace ExportTasks
 						State.Comment
 					};
 				}
-				xb.ListResultRows.AcceptChanges();
+				owningExporter.ListResultRows.AcceptChanges();
 				// ResultSet is accepted as well because WriteDataSetToFile serialises ResultSet.
-				xb.ResultSet.AcceptChanges();
+				owningExporter.ResultSet.AcceptChanges();
 			}
 			catch (Exception ex)
 			{
@@ -126,7 +126,7 @@ namespace ExportTasks
 				// previous content is replaced.
 				using (FileStream fileStream = new FileStream(path, File.Exists(path) ? FileMode.Truncate : FileMode.Create, FileAccess.Write))
 				{
-					xb.ResultSet.WriteXml(fileStream);
+					owningExporter.ResultSet.WriteXml(fileStream);
 				}
 			}
 			catch (Exception ex)
