@@ -154,7 +154,7 @@ namespace ExportTasks
 
     internal partial class MetadataExporter
     {
-        private readonly SharePointListExporter yd;
+        private readonly SharePointListExporter parentExporter;
 
         private readonly ExportApi.ExportOptions currentList;
     }

@@ -17,7 +17,7 @@ namespace ExportTasks
 	{
 		internal MetadataExporter(SharePointListExporter exporter, ExportApi.ExportOptions options)
 		{
-			yd = exporter;
+			parentExporter = exporter;
 			currentList = options;
 		}
 		/// <summary>
@@ -39,12 +39,12 @@ namespace ExportTasks
 				// one URL map to the same row.
 				string text3 = HttpUtility.UrlDecode(uri.AbsoluteUri);
 				IList<ExportApi.ExportContext2> list = await currentList.GetListFields();
-				DataRow dataRow = yd.ListTable.Rows.Find(text3);
+				DataRow dataRow = parentExporter.ListTable.Rows.Find(text3);
 				// Column, field and missing-field rows are added only the first time a URL is
 				// seen. Later runs refresh only the ListTable row, so detail rows are never duplicated.
 				if (dataRow == null)
 				{
-					yd.ListTable.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
+					parentExporter.ListTable.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
 					// With None, no ColumnTable rows are added, but ViewTable still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
@@ -56,7 +56,7 @@ namespace ExportTasks
 						default:
 							foreach (ExportApi.ExportContext2 item5 in list)
 							{
-								yd.ColumnTable.Rows.Add(text3, item5.GetDisplayName(), item5.GetFieldTypeName(), true);
+								parentExporter.ColumnTable.Rows.Add(text3, item5.GetDisplayName(), item5.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.SelectedColumns:
@@ -68,11 +68,11 @@ namespace ExportTasks
 							{
 								if (item6 is null)
 								{
-									yd.ColumnTable.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
+									parentExporter.ColumnTable.Rows.Add(text3, item6.GetInternalName(), StringTable.ReadText289(), false);
 								}
 								else
 								{
-									yd.ColumnTable.Rows.Add(text3, item6.GetDisplayName(), item6.GetFieldTypeName(), true);
+									parentExporter.ColumnTable.Rows.Add(text3, item6.GetDisplayName(), item6.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -83,7 +83,7 @@ namespace ExportTasks
 							where !x.IsFieldHidden() || x.GetInternalName() == StringTable.ReadText299()
 							select x)
 							{
-								yd.ColumnTable.Rows.Add(text3, item7.GetDisplayName(), item7.GetFieldTypeName(), true);
+								parentExporter.ColumnTable.Rows.Add(text3, item7.GetDisplayName(), item7.GetFieldTypeName(), true);
 							}
 							break;
 						case ExportMetadataColumnsOptions.CustomColumns:
@@ -91,11 +91,11 @@ namespace ExportTasks
 							{
 								if (!item8.IsColumnHidden() && (!(item8.GetFieldTypeName() != StringTable.ReadText290()) || !item8.IsFromBaseType()))
 								{
-									yd.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
+									parentExporter.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 								else if (string.Equals(item8.GetInternalName(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.GetInternalName(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
 								{
-									yd.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
+									parentExporter.ColumnTable.Rows.Add(text3, item8.GetDisplayName(), item8.GetFieldTypeName(), true);
 								}
 							}
 							break;
@@ -103,7 +103,7 @@ namespace ExportTasks
 					}
 					foreach (ExportApi.ExportContext2 item9 in list)
 					{
-						yd.ViewTable.Rows.Add(text3, item9.GetDisplayName(), item9.GetFieldTypeName());
+						parentExporter.ViewTable.Rows.Add(text3, item9.GetDisplayName(), item9.GetFieldTypeName());
 					}
 					// Each configured filter field with no list field of the same display name
 					// (ignoring case) is recorded in ExtraTable.
@@ -121,15 +121,15 @@ namespace ExportTasks
 							}
 							if (!flag)
 							{
-								yd.ExtraTable.Rows.Add(text3, current2.DisplayName, current2.FieldType, StringTable.ReadText297());
+								parentExporter.ExtraTable.Rows.Add(text3, current2.DisplayName, current2.FieldType, StringTable.ReadText297());
 							}
 						}
 					}
-					yd.ListTable.AcceptChanges();
-					yd.ColumnTable.AcceptChanges();
-					yd.FlagTable.AcceptChanges();
-					yd.ViewTable.AcceptChanges();
-					yd.ExtraTable.AcceptChanges();
+					parentExporter.ListTable.AcceptChanges();
+					parentExporter.ColumnTable.AcceptChanges();
+					parentExporter.FlagTable.AcceptChanges();
+					parentExporter.ViewTable.AcceptChanges();
+					parentExporter.ExtraTable.AcceptChanges();
 				}
 				else
 				{
@@ -145,7 +145,7 @@ namespace ExportTasks
 						true,
 						string.Empty
 					};
-					yd.ListTable.AcceptChanges();
+					parentExporter.ListTable.AcceptChanges();
 				}
 			}
 			catch (Exception ex)
@@ -165,7 +165,7 @@ namespace ExportTasks
 				{
 					// The XML is written in UTF-16 (Encoding.Unicode).
 					XmlWriter w = new XmlTextWriter(stream, Encoding.Unicode);
-					yd.MetadataSet.WriteXml(w);
+					parentExporter.MetadataSet.WriteXml(w);
 				}
 			}
 			catch (Exception ex)
