@@ -386,7 +386,7 @@ namespace ExportApi
 
         public bool __ne8c9393ff2519c6b3e0ef511() => Settings.EnableMinorVersions;
 
-        public bool rlHaW() => Settings.EnableModeration;
+        public bool IsModerated() => Settings.EnableModeration;
 
         public bool RequiresCheckout() => Settings.ForceCheckout;
 
