@@ -390,7 +390,7 @@ namespace ExportApi
 
         public bool RequiresCheckout() => Settings.ForceCheckout;
 
-        public bool gZyGOZ() => Settings.Hidden;
+        public bool IsListHidden() => Settings.Hidden;
 
         /// <summary>The list's columns (GetFieldsAsync).</summary>
         public Task<IList<ExportContext2>> GetListFields() => GetFieldsAsync();

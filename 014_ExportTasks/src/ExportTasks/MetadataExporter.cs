@@ -44,7 +44,7 @@ namespace ExportTasks
 				// seen. Later runs refresh only the ListTable row, so detail rows are never duplicated.
 				if (dataRow == null)
 				{
-					parentExporter.ListTable.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.IsModerated(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
+					parentExporter.ListTable.Rows.Add(text3, currentList.IsVersioningEnabled(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.IsModerated(), currentList.RequiresCheckout(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.IsListHidden());
 					// With None, no ColumnTable rows are added, but ViewTable still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
