@@ -933,9 +933,9 @@ namespace MetadataImport
 				if(!__n454c6f140f66666ed64a6c90())					
 					return "";				
 				QcuuO = ResourceStrings.azi();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				if(System.DBNull.Value.Equals(Row[QcuuO]))					
 					return Evaluation.FileInspector.__nd5cd44803e992bab0b06305a();
-				return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();			
+				return Row[QcuuO].ToString();			
 			}			
 			set			
 			{				
@@ -944,9 +944,9 @@ namespace MetadataImport
 				// An empty name is stored as DBNull, which reads back as the FileInspector value
 				// rather than as an empty string.
 				if(value == "")					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;				
+					Row[QcuuO] = System.DBNull.Value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[QcuuO] = value;			
 			}		
 		}		
 		public MoveRuleTable.MoveOptions MoveOption		
@@ -956,9 +956,9 @@ namespace MetadataImport
 				if(!__n454c6f140f66666ed64a6c90())					
 					return MoveRuleTable.MoveOptions.DoNotMove;				
 				QcuuO = ResourceStrings.azh();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				if(System.DBNull.Value.Equals(Row[QcuuO]))					
 					return MoveRuleTable.MoveOptions.DoNotMove;				
-				return (MoveRuleTable.MoveOptions) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (MoveRuleTable.MoveOptions) Row[QcuuO];			
 			}			
 			set			
 			{				
@@ -967,9 +967,9 @@ namespace MetadataImport
 				// DoNotMove is stored as DBNull, which the getter maps back to DoNotMove, so the
 				// value round-trips.
 				if(value == MoveOptions.DoNotMove)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;				
+					Row[QcuuO] = System.DBNull.Value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[QcuuO] = value;			
 			}		
 		}		
 		public bool IncludeSubfolders		
@@ -980,9 +980,9 @@ namespace MetadataImport
 					return true;								
 				QcuuO = ResourceStrings.azg();				
 				// A DBNull column and a missing row both read as true.
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				if(System.DBNull.Value.Equals(Row[QcuuO]))					
 					return true;				
-				return (bool) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (bool) Row[QcuuO];			
 			}			
 			set			
 			{				
@@ -990,9 +990,9 @@ namespace MetadataImport
 				QcuuO = ResourceStrings.azg();				
 				// False is stored as a value and not as DBNull, because DBNull reads back as true.
 				if(value == false)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;				
+					Row[QcuuO] = value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[QcuuO] = value;			
 			}		
 		}		
 		public bool SkipEmpty		
@@ -1002,18 +1002,18 @@ namespace MetadataImport
 				if(!__n454c6f140f66666ed64a6c90())					
 					return true;								
 				QcuuO = ResourceStrings.azf();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				if(System.DBNull.Value.Equals(Row[QcuuO]))					
 					return true;				
-				return (bool) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (bool) Row[QcuuO];			
 			}			
 			set			
 			{				
 				__n444fcef151d2d7ece3fc9587();				
 				QcuuO = ResourceStrings.azf();				
 				if(value == false)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;				
+					Row[QcuuO] = value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[QcuuO] = value;			
 			}		
 		}		
 		public bool EnableRule		
@@ -1023,18 +1023,18 @@ namespace MetadataImport
 				if(!__n454c6f140f66666ed64a6c90())					
 					return true;								
 				QcuuO = ResourceStrings.aze();				
-				if(System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))					
+				if(System.DBNull.Value.Equals(Row[QcuuO]))					
 					return true;				
-				return (bool) __nbfcebf0c7665626a77e0be88[QcuuO];			
+				return (bool) Row[QcuuO];			
 			}			
 			set			
 			{				
 				__n444fcef151d2d7ece3fc9587();				
 				QcuuO = ResourceStrings.aze();				
 				if(value == false)					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;				
+					Row[QcuuO] = value;				
 				else					
-					__nbfcebf0c7665626a77e0be88[QcuuO] = value;			
+					Row[QcuuO] = value;			
 			}		
 		}
 	}

@@ -29,11 +29,6 @@ namespace Contracts
             get { return m_DataRow; }
         }
 
-        protected DataRow __nbfcebf0c7665626a77e0be88
-        {
-            get { return m_DataRow; }
-        }
-
         /// <summary>The column the accessor reads or writes next.</summary>
         protected string ColumnName
         {

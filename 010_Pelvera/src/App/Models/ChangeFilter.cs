@@ -35,7 +35,7 @@ namespace App.Models
 					return false;
 				}
 				this.QcuuO = Resources.Messages.dep();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -43,10 +43,10 @@ namespace App.Models
 				this.QcuuO = Resources.Messages.dep();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.QcuuO] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -59,7 +59,7 @@ namespace App.Models
 					return false;
 				}
 				this.QcuuO = Resources.Messages.deo();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -67,10 +67,10 @@ namespace App.Models
 				this.QcuuO = Resources.Messages.deo();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.QcuuO] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -83,7 +83,7 @@ namespace App.Models
 					return false;
 				}
 				this.QcuuO = Resources.Messages.den();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -91,10 +91,10 @@ namespace App.Models
 				this.QcuuO = Resources.Messages.den();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.QcuuO] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -107,7 +107,7 @@ namespace App.Models
 					return false;
 				}
 				this.QcuuO = Resources.Messages.dem();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -115,10 +115,10 @@ namespace App.Models
 				this.QcuuO = Resources.Messages.dem();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.QcuuO] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -131,9 +131,9 @@ namespace App.Models
 					return "";
 				}
 				this.QcuuO = Resources.Messages.bxq();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+					return this.Row[this.QcuuO].ToString();
 				}
 				return "";
 			}
@@ -143,10 +143,10 @@ namespace App.Models
 				this.QcuuO = Resources.Messages.bxq();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -159,9 +159,9 @@ namespace App.Models
 					return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 				}
 				this.QcuuO = Resources.Messages.del();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (Pelvera.XPlica.Exporting.Model.ChangedTypes)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (Pelvera.XPlica.Exporting.Model.ChangedTypes)this.Row[this.QcuuO];
 				}
 				return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 			}
@@ -169,7 +169,7 @@ namespace App.Models
 			{
 				base.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Resources.Messages.del();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 	}

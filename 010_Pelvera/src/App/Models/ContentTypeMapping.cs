@@ -117,11 +117,11 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
             QcuuO=Resources.Messages.czn();
             // The cell is compared with the DBNull singleton. A stored default is kept as DBNull,
             // so this branch also covers a value that was explicitly set to UseDefault.
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[QcuuO];
                 }
             }
         }
@@ -134,9 +134,9 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
         // to UseDefault leaves the cell DBNull, and the getter then returns UseDefault. If the default
         // ever changes, the two getter returns and this comparison must change together. Otherwise
         // setting the old default stores DBNull and reads back as the new one.
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -149,12 +149,12 @@ public string ContentTypeName {
         }
         else {
             QcuuO=Resources.Messages.czm();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
                 // The column is typed string, so ToString returns the stored text unchanged.
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
@@ -162,9 +162,9 @@ public string ContentTypeName {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czm();
         // Only the exact empty string becomes DBNull. "" and an unset cell both read back as "".
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -177,20 +177,20 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
         }
         else {
             QcuuO=Resources.Messages.czl();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czl();
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string ParentContentTypeName {
@@ -200,20 +200,20 @@ public string ParentContentTypeName {
         }
         else {
             QcuuO=Resources.Messages.czk();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czk();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -227,20 +227,20 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
         }
         else {
             QcuuO=Resources.Messages.czj();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czj();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string ApprovalComment {
@@ -250,20 +250,20 @@ public string ApprovalComment {
         }
         else {
             QcuuO=Resources.Messages.czi();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czi();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string ApprovalReviewer {
@@ -273,20 +273,20 @@ public string ApprovalReviewer {
         }
         else {
             QcuuO=Resources.Messages.czh();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czh();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalStatus {
@@ -296,20 +296,20 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalSta
         }
         else {
             QcuuO=Resources.Messages.czg();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czg();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string SecondaryApprovalComment {
@@ -319,20 +319,20 @@ public string SecondaryApprovalComment {
         }
         else {
             QcuuO=Resources.Messages.czf();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czf();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string ApprovalWorkflowName {
@@ -342,20 +342,20 @@ public string ApprovalWorkflowName {
         }
         else {
             QcuuO=Resources.Messages.cze();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cze();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -369,22 +369,22 @@ public bool IsContentTypeHidden {
         }
         else {
             QcuuO=Resources.Messages.czd();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
                 // The cast unboxes the stored object. The column is typed bool, so anything stored
                 // through this table is a bool.
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czd();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -398,20 +398,20 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
         }
         else {
             QcuuO=Resources.Messages.czc();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czc();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -424,20 +424,20 @@ public string CreatedDateFormula {
         }
         else {
             QcuuO=Resources.Messages.czb();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czb();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -450,20 +450,20 @@ public bool IsCreatedDateLocked {
         }
         else {
             QcuuO=Resources.Messages.cza();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cza();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -476,20 +476,20 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
         }
         else {
             QcuuO=Resources.Messages.cyz();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyz();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string ModifiedDateFormula {
@@ -499,20 +499,20 @@ public string ModifiedDateFormula {
         }
         else {
             QcuuO=Resources.Messages.cyy();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyy();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public bool IsModifiedDateLocked {
@@ -522,20 +522,20 @@ public bool IsModifiedDateLocked {
         }
         else {
             QcuuO=Resources.Messages.cyx();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyx();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -549,20 +549,20 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
         }
         else {
             QcuuO=Resources.Messages.cyw();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyw();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string ModifiedByFormula {
@@ -572,20 +572,20 @@ public string ModifiedByFormula {
         }
         else {
             QcuuO=Resources.Messages.cyv();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyv();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public bool IsModifiedByLocked {
@@ -595,20 +595,20 @@ public bool IsModifiedByLocked {
         }
         else {
             QcuuO=Resources.Messages.cyu();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyu();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -621,20 +621,20 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
         }
         else {
             QcuuO=Resources.Messages.cyt();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyt();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string CreatedByFormula {
@@ -644,20 +644,20 @@ public string CreatedByFormula {
         }
         else {
             QcuuO=Resources.Messages.cys();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cys();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -671,11 +671,11 @@ public string DocumentNumberFormula {
         }
         else {
             QcuuO=Resources.Messages.cyr();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[QcuuO];
                 }
             }
         }
@@ -684,7 +684,7 @@ public string DocumentNumberFormula {
         QcuuO=Resources.Messages.cyr();
         // The value is stored as given, with no mapping to DBNull. An empty string is kept as ""
         // in the cell, so the row differs from an unset one even though both read back as "".
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -698,11 +698,11 @@ public string DocumentNumberPrefix {
         }
         else {
             QcuuO=Resources.Messages.cyq();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[QcuuO];
                 }
             }
         }
@@ -710,7 +710,7 @@ public string DocumentNumberPrefix {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyq();
         // Stored as given, so "" occupies the cell instead of leaving it DBNull.
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -723,20 +723,20 @@ public bool IsDocumentNumberLocked {
         }
         else {
             QcuuO=Resources.Messages.cyp();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyp();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -750,20 +750,20 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
         }
         else {
             QcuuO=Resources.Messages.cyo();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyo();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -776,20 +776,20 @@ public string RetentionFormula {
         }
         else {
             QcuuO=Resources.Messages.cyn();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyn();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public bool IsRetentionLocked {
@@ -799,20 +799,20 @@ public bool IsRetentionLocked {
         }
         else {
             QcuuO=Resources.Messages.cym();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cym();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -825,20 +825,20 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
         }
         else {
             QcuuO=Resources.Messages.cyl();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyl();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string ExpirationFormula {
@@ -848,20 +848,20 @@ public string ExpirationFormula {
         }
         else {
             QcuuO=Resources.Messages.cyk();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyk();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public bool IsExpirationLocked {
@@ -871,20 +871,20 @@ public bool IsExpirationLocked {
         }
         else {
             QcuuO=Resources.Messages.cyj();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyj();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -897,20 +897,20 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
         }
         else {
             QcuuO=Resources.Messages.cyi();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyi();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string StatusFormula {
@@ -920,20 +920,20 @@ public string StatusFormula {
         }
         else {
             QcuuO=Resources.Messages.cyh();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyh();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public bool IsStatusLocked {
@@ -943,20 +943,20 @@ public bool IsStatusLocked {
         }
         else {
             QcuuO=Resources.Messages.cyg();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyg();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -970,20 +970,20 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
         }
         else {
             QcuuO=Resources.Messages.cyf();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyf();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 public string OwnerFormula {
@@ -993,20 +993,20 @@ public string OwnerFormula {
         }
         else {
             QcuuO=Resources.Messages.cye();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cye();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1019,20 +1019,20 @@ public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
         }
         else {
             QcuuO=Resources.Messages.cyd();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyd();
-        if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1045,20 +1045,20 @@ public string FailSafeValue {
         }
         else {
             QcuuO=Resources.Messages.cyc();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyc();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1072,20 +1072,20 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
         }
         else {
             QcuuO=Resources.Messages.cyb();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
             }
             else {
-                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyb();
-        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1099,20 +1099,20 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUse
         }
         else {
             QcuuO=Resources.Messages.cya();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
             }
             else {
-                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cya();
-        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1125,20 +1125,20 @@ public string MetadataXmlElement {
         }
         else {
             QcuuO=Resources.Messages.cxz();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxz();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1151,20 +1151,20 @@ public string MetadataXmlRoot {
         }
         else {
             QcuuO=Resources.Messages.cxy();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxy();
-        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1177,20 +1177,20 @@ public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
         }
         else {
             QcuuO=Resources.Messages.cxx();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxx();
-        if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1204,18 +1204,18 @@ public string MetadataSourceName {
         }
         else {
             QcuuO=Resources.Messages.cxw();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxw();
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1228,18 +1228,18 @@ public string MetadataTargetName {
         }
         else {
             QcuuO=Resources.Messages.cxv();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return "";
             }
             else {
-                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (string)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxv();
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1252,20 +1252,20 @@ public bool IsMetadataImportEnabled {
         }
         else {
             QcuuO=Resources.Messages.cxu();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxu();
-        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1279,11 +1279,11 @@ public bool IsMetadataOverwriteEnabled {
         }
         else {
             QcuuO=Resources.Messages.cxt();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return false;
             }
             else {
-                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (bool)Row[QcuuO];
                 }
             }
         }
@@ -1291,7 +1291,7 @@ public bool IsMetadataOverwriteEnabled {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxt();
         // Written without the default-to-DBNull mapping the other bool setters use.
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>
@@ -1305,20 +1305,20 @@ public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInFieldAppendMod
         }
         else {
             QcuuO=Resources.Messages.dph();
-            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[QcuuO])) {
                 return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.dph();
-        if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) Row[QcuuO]=System.DBNull.Value;
         else
-        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        Row[QcuuO]=value;
         }
     }
 /// <summary>

@@ -25,11 +25,11 @@ namespace App.Models {
                 }
                 else {
                     QcuuO = Resources.Messages.dev();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
                         return global::System.String.Empty;
                     }
                     else {
-                        return this.__nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                        return this.Row[QcuuO].ToString();
                     }
                 }
             }
@@ -37,10 +37,10 @@ namespace App.Models {
                 this.__n444fcef151d2d7ece3fc9587();
                 QcuuO = Resources.Messages.dev();
                 if ((global::System.String.Empty.Equals(value) == true)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = global::System.DBNull.Value;
+                    this.Row[QcuuO] = global::System.DBNull.Value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
             }
         }
@@ -52,11 +52,11 @@ namespace App.Models {
                 }
                 else {
                     QcuuO = Resources.Messages.deu();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
                         return global::System.String.Empty;
                     }
                     else {
-                        return this.__nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                        return this.Row[QcuuO].ToString();
                     }
                 }
             }
@@ -64,10 +64,10 @@ namespace App.Models {
                 this.__n444fcef151d2d7ece3fc9587();
                 QcuuO = Resources.Messages.deu();
                 if ((global::System.String.Empty.Equals(value) == true)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = global::System.DBNull.Value;
+                    this.Row[QcuuO] = global::System.DBNull.Value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
             }
         }
@@ -110,11 +110,11 @@ namespace App.Models {
                 }
                 else {
                     QcuuO = Resources.Messages.des();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
                         return true;
                     }
                     else {
-                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((bool)(this.Row[QcuuO]));
                     }
                 }
             }
@@ -122,10 +122,10 @@ namespace App.Models {
                 this.__n444fcef151d2d7ece3fc9587();
                 QcuuO = Resources.Messages.des();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
             }
         }
@@ -137,11 +137,11 @@ namespace App.Models {
                 }
                 else {
                     QcuuO = Resources.Messages.der();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
                         return 1;
                     }
                     else {
-                        return ((int)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((int)(this.Row[QcuuO]));
                     }
                 }
             }
@@ -149,10 +149,10 @@ namespace App.Models {
                 this.__n444fcef151d2d7ece3fc9587();
                 QcuuO = Resources.Messages.der();
                 if ((value == 1)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
             }
         }
@@ -164,11 +164,11 @@ namespace App.Models {
                 }
                 else {
                     QcuuO = Resources.Messages.czv();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
                         return false;
                     }
                     else {
-                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((bool)(this.Row[QcuuO]));
                     }
                 }
             }
@@ -176,10 +176,10 @@ namespace App.Models {
                 this.__n444fcef151d2d7ece3fc9587();
                 QcuuO = Resources.Messages.czv();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
             }
         }
@@ -191,11 +191,11 @@ namespace App.Models {
                 }
                 else {
                     QcuuO = Resources.Messages.czu();
-                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
                         return true;
                     }
                     else {
-                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                        return ((bool)(this.Row[QcuuO]));
                     }
                 }
             }
@@ -203,10 +203,10 @@ namespace App.Models {
                 this.__n444fcef151d2d7ece3fc9587();
                 QcuuO = Resources.Messages.czu();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    this.Row[QcuuO] = value;
                 }
             }
         }

@@ -80,7 +80,7 @@ namespace App.Models {
         public string ColumnName
         {
             // The pattern for every accessor: if __n454c6f140f66666ed64a6c90() is false, the
-            // getter returns the default without indexing __nbfcebf0c7665626a77e0be88.
+            // getter returns the default without indexing Row.
             get {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 // QcuuO is an instance field reused by every accessor. It is always assigned right
@@ -89,23 +89,23 @@ namespace App.Models {
 
                 // DBNull stands for "not set" and reads back as "". Both a stored "" and an unset
                 // cell give the same result.
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[QcuuO].ToString();
             }
             set {
                 // Setters call __n444fcef151d2d7ece3fc9587() before touching
-                // __nbfcebf0c7665626a77e0be88. Keep that call ahead of the indexer.
+                // Row. Keep that call ahead of the indexer.
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.cxz();
 
                 // "" is stored as DBNull, so the empty string never appears in the cell. Reading
                 // it back still gives "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -117,19 +117,19 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 QcuuO = Messages.cxy();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.cxy();
 
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -141,10 +141,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 QcuuO = Messages.cxx();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 else
-                    return (Pelvera.Dockit.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -154,9 +154,9 @@ namespace App.Models {
                 // the getter maps DBNull back to ImportAll, so the round trip holds. The other
                 // enum setters follow the same rule with their own default.
                 if (value == Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -169,10 +169,10 @@ namespace App.Models {
 
                 // DBNull is checked before the (string) cast, so an unset cell never reaches the
                 // cast.
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -180,7 +180,7 @@ namespace App.Models {
                 // Unlike ColumnName, the value is stored as given, so "" is kept as "" and not
                 // turned into DBNull. The getter returns "" for both cases. The same holds for
                 // AttributeValue and AttributeNamespace.
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[QcuuO] = value;
             }
         }
 
@@ -191,15 +191,15 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 QcuuO = Messages.cxv();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.cxv();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[QcuuO] = value;
             }
         }
 
@@ -210,15 +210,15 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 QcuuO = Messages.ddp();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.ddp();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[QcuuO] = value;
             }
         }
 
@@ -229,10 +229,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
                 QcuuO = Messages.dph();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
                 else
-                    return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -240,9 +240,9 @@ namespace App.Models {
 
                 // AlwaysAddNewValues is the default here and is stored as DBNull.
                 if (value == Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -253,10 +253,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
                 QcuuO = Messages.ddo();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
                 else
-                    return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -264,9 +264,9 @@ namespace App.Models {
 
                 // UseDefault is kept as DBNull and read back as UseDefault.
                 if (value == Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -277,10 +277,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
                 QcuuO = Messages.cya();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
                 else
-                    return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -288,9 +288,9 @@ namespace App.Models {
 
                 // Identity is the default user id query and is never written to the cell.
                 if (value == Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -301,19 +301,19 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 QcuuO = Messages.ddm();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 else
-                    return (Pelvera.Dockit.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.ddm();
 
                 if (value == Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -329,10 +329,10 @@ namespace App.Models {
                     QcuuO = Messages.ddl();
 
                     // An unset cell means true. Only an explicitly stored false turns import off.
-                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[QcuuO]))
                         return true;
                     else
-                        return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                        return (bool)Row[QcuuO];
                 }
                 catch 
                 {
@@ -346,7 +346,7 @@ namespace App.Models {
                 QcuuO = Messages.ddl();
                 // Both true and false are stored as given. There is no way to clear the cell back
                 // to DBNull through this setter.
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[QcuuO] = value;
             }
         }
 
@@ -358,16 +358,16 @@ namespace App.Models {
                 QcuuO = Messages.cxt();
 
                 // As with ShouldImport, unset reads as true.
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return true;
                 else
-                    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (bool)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.cxt();
                 // Stored as given, like ShouldImport. Once set, the cell keeps a real boolean.
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[QcuuO] = value;
             }
         }
 
@@ -446,10 +446,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return CheckinCommentsOptions.None;
                 QcuuO = Messages.dct();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return CheckinCommentsOptions.None;
                 else
-                    return (CheckinCommentsOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (CheckinCommentsOptions)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -457,9 +457,9 @@ namespace App.Models {
 
                 // None is the default and is stored as DBNull.
                 if (value == CheckinCommentsOptions.None)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -470,10 +470,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return ExistingFileSettingsOptions.DontOverwrite;
                 QcuuO = Messages.dcs();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return ExistingFileSettingsOptions.DontOverwrite;
                 else
-                    return (ExistingFileSettingsOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (ExistingFileSettingsOptions)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -481,9 +481,9 @@ namespace App.Models {
 
                 // DontOverwrite is the default. An unset cell reads as DontOverwrite.
                 if (value == ExistingFileSettingsOptions.DontOverwrite)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -494,10 +494,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return CheckedOutUserOptions.LeaveAsIs;
                 QcuuO = Messages.dcr();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return CheckedOutUserOptions.LeaveAsIs;
                 else
-                    return (CheckedOutUserOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (CheckedOutUserOptions)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -505,9 +505,9 @@ namespace App.Models {
 
                 // LeaveAsIs is never stored. It reads back from DBNull.
                 if (value == CheckedOutUserOptions.LeaveAsIs)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -518,19 +518,19 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return DocumentStatusOptions.CheckIn;
                 QcuuO = Messages.dcq();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return DocumentStatusOptions.CheckIn;
                 else
-                    return (DocumentStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (DocumentStatusOptions)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.dcq();
 
                 if (value == DocumentStatusOptions.CheckIn)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -541,10 +541,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 QcuuO = Messages.dcb();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -552,9 +552,9 @@ namespace App.Models {
 
                 // "" clears the cell, and an unset cell reads as "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -565,14 +565,14 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return 0;
                 QcuuO = Messages.dcp();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return 0;
                 else
                 {
                     int majorVersion;
                     // The cell is an Int32 column, so this unboxing cast holds for any stored
                     // value.
-                    majorVersion = (int) __nbfcebf0c7665626a77e0be88[QcuuO];
+                    majorVersion = (int) Row[QcuuO];
                     return majorVersion;
                 }
             }
@@ -583,9 +583,9 @@ namespace App.Models {
                 // Zero and negative values clear the cell, and the getter then gives 0. For
                 // example, setting -3 reads back as 0 and setting 4 reads back as 4.
                 if (value <= 0) 
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -596,10 +596,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return false;
                 QcuuO = Messages.dco();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return false;
                 else
-                    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (bool)Row[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -607,9 +607,9 @@ namespace App.Models {
 
                 // Only true is ever stored. false clears the cell, which reads back as false.
                 if (value == false) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 } else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = true;
+                    Row[QcuuO] = true;
                 }
             }
         }
@@ -624,10 +624,10 @@ namespace App.Models {
                     if (!__n454c6f140f66666ed64a6c90()) return false;
                     QcuuO = Messages.dcn();
 
-                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[QcuuO]))
                         return false;
                     else
-                        return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                        return (bool)Row[QcuuO];
                 }
                 catch 
                 {
@@ -641,7 +641,7 @@ namespace App.Models {
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.dcn();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[QcuuO] = value;
             }
         }
 
@@ -652,10 +652,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 QcuuO = Messages.cqv();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -663,9 +663,9 @@ namespace App.Models {
 
                 // "" is stored as DBNull and reads back as "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -678,17 +678,17 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return Messages.ckh();
                 QcuuO = Messages.dcm();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return Messages.ckh();
                 else
-                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (string)Row[QcuuO];
             }
             // Stored as given. Setting "" keeps "" and does not fall back to Messages.ckh(). Only
             // DBNull brings that default back.
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.dcm();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                Row[QcuuO] = value;
             }
         }
 
@@ -703,10 +703,10 @@ namespace App.Models {
                     if (!__n454c6f140f66666ed64a6c90()) return maxFileSize;
                     QcuuO = Messages.dcl();
 
-                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[QcuuO]))
                         return maxFileSize;
                     else
-                        maxFileSize = (long)__nbfcebf0c7665626a77e0be88[QcuuO];
+                        maxFileSize = (long)Row[QcuuO];
                 }
                 catch
                 {
@@ -722,9 +722,9 @@ namespace App.Models {
                 // Zero and negative values clear the cell, which then reads back as 1, not 0. For
                 // example, setting 0 gives 1 and setting 2048 gives 2048.
                 if (value <= 0)
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -735,10 +735,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 QcuuO = Messages.dck();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -746,9 +746,9 @@ namespace App.Models {
 
                 // "" is kept as DBNull. TargetPath reads back "" either way.
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 
@@ -759,10 +759,10 @@ namespace App.Models {
                 if (!__n454c6f140f66666ed64a6c90()) return "";
                 QcuuO = Messages.dcj();
 
-                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[QcuuO]))
                     return "";
                 else
-                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -770,9 +770,9 @@ namespace App.Models {
 
                 // "" clears the cell, and an unset SourcePath reads as "".
                 if(value == "")
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                    Row[QcuuO] = System.DBNull.Value;
                 else
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
             }
         }
 

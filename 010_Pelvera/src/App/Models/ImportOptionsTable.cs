@@ -38,7 +38,7 @@ namespace App.Models
 					return true;
 				}
 				this.QcuuO = Messages.cxc();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -46,10 +46,10 @@ namespace App.Models
 				this.QcuuO = Messages.cxc();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.QcuuO] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		public bool AllowAppend
@@ -61,7 +61,7 @@ namespace App.Models
 					return true;
 				}
 				this.QcuuO = Messages.cxb();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -69,10 +69,10 @@ namespace App.Models
 				this.QcuuO = Messages.cxb();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.QcuuO] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		public bool AllowDelete
@@ -84,7 +84,7 @@ namespace App.Models
 					return true;
 				}
 				this.QcuuO = Messages.cxa();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -92,10 +92,10 @@ namespace App.Models
 				this.QcuuO = Messages.cxa();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					this.Row[this.QcuuO] = value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 	}

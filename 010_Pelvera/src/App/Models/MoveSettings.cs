@@ -41,13 +41,13 @@ namespace App.Models
 
                     // DBNull means the value was never set or was cleared, and the AppPaths value
                     // stands in.
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[QcuuO]))
                     {
                         return AppPaths.__nd5cd44803e992bab0b06305a();
                     }
                     else
                     {
-                        return __nbfcebf0c7665626a77e0be88[QcuuO].ToString(); // Name
+                        return Row[QcuuO].ToString(); // Name
                     }
 
                 }
@@ -67,11 +67,11 @@ namespace App.Models
                 // value rather than returning "".
                 if (value == "")
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+                    Row[QcuuO] = DBNull.Value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
 
 
@@ -86,7 +86,7 @@ namespace App.Models
 
                     QcuuO = Messages.cwk();
 
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[QcuuO]))
                     {
                         return MoveOptions.DoNotMove;
                     }
@@ -94,7 +94,7 @@ namespace App.Models
                     {
                         // The column is typed MoveOptions, so the stored object unboxes directly
                         // to the enum.
-                        return (MoveSettings.MoveOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]); // MoveMode
+                        return (MoveSettings.MoveOptions)(Row[QcuuO]); // MoveMode
                     }
 
                 }
@@ -113,11 +113,11 @@ namespace App.Models
                 // Zero is stored as DBNull, and the getter reads DBNull back as DoNotMove.
                 if ((int)(value) == 0)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+                    Row[QcuuO] = DBNull.Value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
 
 
@@ -133,13 +133,13 @@ namespace App.Models
                     QcuuO = Messages.cwj();
 
                     // An unset column reads as true, so a missing value enables this option.
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[QcuuO]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // Enabled
+                        return (System.Boolean)(Row[QcuuO]); // Enabled
                     }
 
                 }
@@ -158,11 +158,11 @@ namespace App.Models
                 // default true.
                 if ((Boolean)(value) == false)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -175,13 +175,13 @@ namespace App.Models
 
                     QcuuO = Messages.cwi();
 
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[QcuuO]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // ShowPrompt
+                        return (System.Boolean)(Row[QcuuO]); // ShowPrompt
                     }
 
                 }
@@ -198,11 +198,11 @@ namespace App.Models
 
                 if ((Boolean)(value) == false)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -215,13 +215,13 @@ namespace App.Models
 
                     QcuuO = Messages.cwh();
 
-                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    if (DBNull.Value.Equals(Row[QcuuO]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // ExtraOption
+                        return (System.Boolean)(Row[QcuuO]); // ExtraOption
                     }
 
                 }
@@ -238,11 +238,11 @@ namespace App.Models
 
                 if ((Boolean)(value) == false)
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
                 else
                 {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }

@@ -57,11 +57,11 @@ namespace App.Models
 					return "";
 				}
 				this.QcuuO = Messages.coh();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.QcuuO].ToString();
 			}
 			set
 			{
@@ -69,10 +69,10 @@ namespace App.Models
 				this.QcuuO = Messages.coh();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		public string Url
@@ -84,11 +84,11 @@ namespace App.Models
 					return "";
 				}
 				this.QcuuO = Messages.cwy();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.QcuuO].ToString();
 			}
 			set
 			{
@@ -96,10 +96,10 @@ namespace App.Models
 				this.QcuuO = Messages.cwy();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		public string Description
@@ -111,11 +111,11 @@ namespace App.Models
 					return "";
 				}
 				this.QcuuO = Messages.cwx();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.QcuuO].ToString();
 			}
 			set
 			{
@@ -123,10 +123,10 @@ namespace App.Models
 				this.QcuuO = Messages.cwx();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		/// <summary>
@@ -139,7 +139,7 @@ namespace App.Models
 			get
 			{
 				this.QcuuO = Messages.cwt();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (DBNull.Value.Equals(this.Row[this.QcuuO]) || Convert.ToBoolean(this.Row[this.QcuuO]))
 				{
 					return Messages.cwu();
 				}
@@ -165,13 +165,13 @@ namespace App.Models
 					return true;
 				}
 				this.QcuuO = Messages.cwt();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+				return DBNull.Value.Equals(this.Row[this.QcuuO]) || Convert.ToBoolean(this.Row[this.QcuuO]);
 			}
 			set
 			{
 				this.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Messages.cwt();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		public bool IsRequired
@@ -183,13 +183,13 @@ namespace App.Models
 					return false;
 				}
 				this.QcuuO = Messages.cws();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && Convert.ToBoolean(this.Row[this.QcuuO]);
 			}
 			set
 			{
 				this.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Messages.cws();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		public string Label
@@ -201,11 +201,11 @@ namespace App.Models
 					return "";
 				}
 				this.QcuuO = Messages.cwr();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
 					return "";
 				}
-				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				return this.Row[this.QcuuO].ToString();
 			}
 			set
 			{
@@ -213,10 +213,10 @@ namespace App.Models
 				this.QcuuO = Messages.cwr();
 				if (value == "")
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		public bool IsDefault
@@ -228,13 +228,13 @@ namespace App.Models
 					return false;
 				}
 				this.QcuuO = Messages.cwq();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && Convert.ToBoolean(this.Row[this.QcuuO]);
 			}
 			set
 			{
 				this.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Messages.cwq();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		/// <summary>
@@ -250,11 +250,11 @@ namespace App.Models
 					return StsProvider.Tenant;
 				}
 				this.QcuuO = Messages.cwp();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
 					return StsProvider.Tenant;
 				}
-				return (StsProvider)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return (StsProvider)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -262,10 +262,10 @@ namespace App.Models
 				this.QcuuO = Messages.cwp();
 				if (value == StsProvider.Tenant)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 		/// <summary>
@@ -281,11 +281,11 @@ namespace App.Models
 					return SPAuthenticationMode.Office365Authentication;
 				}
 				this.QcuuO = Messages.Ю();
-				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
 					return SPAuthenticationMode.Office365Authentication;
 				}
-				return (SPAuthenticationMode)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return (SPAuthenticationMode)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -293,10 +293,10 @@ namespace App.Models
 				this.QcuuO = Messages.Ю();
 				if (value == SPAuthenticationMode.Office365Authentication)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 	}

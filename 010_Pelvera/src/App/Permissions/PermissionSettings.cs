@@ -48,9 +48,9 @@ namespace App.Permissions
 					return NTFSMappingOptions.DoNotAssignNTFSPermissions;
 				}
 				this.QcuuO = Resources.Messages.dei();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (NTFSMappingOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (NTFSMappingOptions)this.Row[this.QcuuO];
 				}
 				return NTFSMappingOptions.DoNotAssignNTFSPermissions;
 			}
@@ -60,10 +60,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.dei();
 				if (value == default(NTFSMappingOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -76,9 +76,9 @@ namespace App.Permissions
 					return LevelofAssignment.Item;
 				}
 				this.QcuuO = Resources.Messages.deh();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (LevelofAssignment)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (LevelofAssignment)this.Row[this.QcuuO];
 				}
 				return LevelofAssignment.Item;
 			}
@@ -88,10 +88,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.deh();
 				if (value == LevelofAssignment.Item)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -104,9 +104,9 @@ namespace App.Permissions
 					return AssignmentOption.RespectiveLevels;
 				}
 				this.QcuuO = Resources.Messages.deg();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (AssignmentOption)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (AssignmentOption)this.Row[this.QcuuO];
 				}
 				return AssignmentOption.RespectiveLevels;
 			}
@@ -116,10 +116,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.deg();
 				if (value == default(AssignmentOption))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -132,9 +132,9 @@ namespace App.Permissions
 					return BreakInheritanceOptions.Break;
 				}
 				this.QcuuO = Resources.Messages.def();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (BreakInheritanceOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (BreakInheritanceOptions)this.Row[this.QcuuO];
 				}
 				return BreakInheritanceOptions.Break;
 			}
@@ -144,10 +144,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.def();
 				if (value == BreakInheritanceOptions.Break)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -160,9 +160,9 @@ namespace App.Permissions
 					return BreakInheritanceandAssignOptions.List;
 				}
 				this.QcuuO = Resources.Messages.dee();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (BreakInheritanceandAssignOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (BreakInheritanceandAssignOptions)this.Row[this.QcuuO];
 				}
 				return BreakInheritanceandAssignOptions.List;
 			}
@@ -172,10 +172,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.dee();
 				if (value == default(BreakInheritanceandAssignOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -188,9 +188,9 @@ namespace App.Permissions
 					return ConsolidateandAssignOptions.List;
 				}
 				this.QcuuO = Resources.Messages.ded();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (ConsolidateandAssignOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (ConsolidateandAssignOptions)this.Row[this.QcuuO];
 				}
 				return ConsolidateandAssignOptions.List;
 			}
@@ -200,10 +200,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.ded();
 				if (value == default(ConsolidateandAssignOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -216,9 +216,9 @@ namespace App.Permissions
 					return SharePermissionsOptions.AssignNTFS;
 				}
 				this.QcuuO = Resources.Messages.cgt();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (SharePermissionsOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (SharePermissionsOptions)this.Row[this.QcuuO];
 				}
 				return SharePermissionsOptions.AssignNTFS;
 			}
@@ -228,10 +228,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.cgt();
 				if (value == default(SharePermissionsOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -244,9 +244,9 @@ namespace App.Permissions
 					return PermissionsExistingOptions.Skip;
 				}
 				this.QcuuO = Resources.Messages.dec();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (PermissionsExistingOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (PermissionsExistingOptions)this.Row[this.QcuuO];
 				}
 				return PermissionsExistingOptions.Skip;
 			}
@@ -256,10 +256,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.dec();
 				if (value == default(PermissionsExistingOptions))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -272,9 +272,9 @@ namespace App.Permissions
 					return SharePermissionAssignmentLevels.List;
 				}
 				this.QcuuO = Resources.Messages.deb();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (SharePermissionAssignmentLevels)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (SharePermissionAssignmentLevels)this.Row[this.QcuuO];
 				}
 				return SharePermissionAssignmentLevels.List;
 			}
@@ -284,10 +284,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.deb();
 				if (value == SharePermissionAssignmentLevels.List)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -300,9 +300,9 @@ namespace App.Permissions
 					return GrantPermissionsOption.Always;
 				}
 				this.QcuuO = Resources.Messages.dea();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (GrantPermissionsOption)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (GrantPermissionsOption)this.Row[this.QcuuO];
 				}
 				return GrantPermissionsOption.Always;
 			}
@@ -312,10 +312,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.dea();
 				if (value == default(GrantPermissionsOption))
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -328,7 +328,7 @@ namespace App.Permissions
 					return true;
 				}
 				this.QcuuO = Resources.Messages.ddz();
-				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -336,10 +336,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.ddz();
 				if (value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = false;
+				this.Row[this.QcuuO] = false;
 			}
 		}
 
@@ -352,7 +352,7 @@ namespace App.Permissions
 					return false;
 				}
 				this.QcuuO = Resources.Messages.dek();
-				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
 			}
 			set
 			{
@@ -360,10 +360,10 @@ namespace App.Permissions
 				this.QcuuO = Resources.Messages.dek();
 				if (!value)
 				{
-					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					this.Row[this.QcuuO] = DBNull.Value;
 					return;
 				}
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = true;
+				this.Row[this.QcuuO] = true;
 			}
 		}
 
@@ -376,9 +376,9 @@ namespace App.Permissions
 					return "";
 				}
 				this.QcuuO = Resources.Messages.ddx();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.QcuuO];
 				}
 				return "";
 			}
@@ -386,7 +386,7 @@ namespace App.Permissions
 			{
 				base.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Resources.Messages.ddx();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -399,9 +399,9 @@ namespace App.Permissions
 					return "";
 				}
 				this.QcuuO = Resources.Messages.ddw();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.QcuuO];
 				}
 				return "";
 			}
@@ -409,7 +409,7 @@ namespace App.Permissions
 			{
 				base.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Resources.Messages.ddw();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -422,9 +422,9 @@ namespace App.Permissions
 					return "";
 				}
 				this.QcuuO = Resources.Messages.ddv();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.QcuuO];
 				}
 				return "";
 			}
@@ -432,7 +432,7 @@ namespace App.Permissions
 			{
 				base.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Resources.Messages.ddv();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -445,9 +445,9 @@ namespace App.Permissions
 					return "";
 				}
 				this.QcuuO = Resources.Messages.ddu();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.QcuuO];
 				}
 				return "";
 			}
@@ -455,7 +455,7 @@ namespace App.Permissions
 			{
 				base.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Resources.Messages.ddu();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 
@@ -468,9 +468,9 @@ namespace App.Permissions
 					return "";
 				}
 				this.QcuuO = Resources.Messages.ddt();
-				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
 				{
-					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (string)this.Row[this.QcuuO];
 				}
 				return "";
 			}
@@ -478,7 +478,7 @@ namespace App.Permissions
 			{
 				base.__n444fcef151d2d7ece3fc9587();
 				this.QcuuO = Resources.Messages.ddt();
-				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+				this.Row[this.QcuuO] = value;
 			}
 		}
 	}

@@ -50,20 +50,20 @@ namespace Export.Data {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
                 QcuuO = FieldNames.bbf();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions)(Row[QcuuO]));
             }
             set {
                 // Every setter calls this before writing to the row.
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bbf();
                 if ((((int)(value)) == 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -78,19 +78,19 @@ namespace Export.Data {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
                 QcuuO = FieldNames.bbe();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(Row[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bbe();
                 if ((((int)(value)) == 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -105,19 +105,19 @@ namespace Export.Data {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
                 QcuuO = FieldNames.bbd();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(Row[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bbd();
                 if ((((int)(value)) == 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -133,10 +133,10 @@ namespace Export.Data {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
                 QcuuO = FieldNames.bbc();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(Row[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -144,10 +144,10 @@ namespace Export.Data {
                 // The test is against the CheckIn member, not against zero as in the other enum
                 // setters.
                 if ((value == global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -162,19 +162,19 @@ namespace Export.Data {
                     return "";
                 }
                 QcuuO = FieldNames.bbb();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bbb();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -189,21 +189,21 @@ namespace Export.Data {
                     return 0;
                 }
                 QcuuO = FieldNames.bba();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return 0;
                 }
                 int i = 0;
-                i = ((int)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                i = ((int)(Row[QcuuO]));
                 return i;
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bba();
                 if ((value <= 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -217,19 +217,19 @@ namespace Export.Data {
                     return false;
                 }
                 QcuuO = FieldNames.baz();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return false;
                 }
-                return ((bool)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((bool)(Row[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.baz();
                 if ((value == false)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = ((bool)(true));
+                    Row[QcuuO] = ((bool)(true));
                 }
             }
         }
@@ -245,10 +245,10 @@ namespace Export.Data {
                         return false;
                     }
                     QcuuO = FieldNames.bay();
-                    if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                         return false;
                     }
-                    return ((bool)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    return ((bool)(Row[QcuuO]));
                 }
                 catch  {
                     return false;
@@ -257,7 +257,7 @@ namespace Export.Data {
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bay();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = ((bool)(value));
+                Row[QcuuO] = ((bool)(value));
             }
         }
         
@@ -267,19 +267,19 @@ namespace Export.Data {
                     return "";
                 }
                 QcuuO = FieldNames.bax();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bax();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = ((string)(value));
+                    Row[QcuuO] = ((string)(value));
                 }
             }
         }
@@ -295,15 +295,15 @@ namespace Export.Data {
                     return FieldNames.baw();
                 }
                 QcuuO = FieldNames.bav();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return FieldNames.baw();
                 }
-                return ((string)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((string)(Row[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bav();
-                __nbfcebf0c7665626a77e0be88[QcuuO] = ((string)(value));
+                Row[QcuuO] = ((string)(value));
             }
         }
         
@@ -319,10 +319,10 @@ namespace Export.Data {
                         return ((long)(1));
                     }
                     QcuuO = FieldNames.bau();
-                    if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                         return ((long)(1));
                     }
-                    i = ((long)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    i = ((long)(Row[QcuuO]));
                 }
                 catch  {
                     i = ((long)(1));
@@ -333,10 +333,10 @@ namespace Export.Data {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bau();
                 if ((value <= 0)) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -347,19 +347,19 @@ namespace Export.Data {
                     return "";
                 }
                 QcuuO = FieldNames.bat();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bat();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }
@@ -370,19 +370,19 @@ namespace Export.Data {
                     return "";
                 }
                 QcuuO = FieldNames.bas();
-                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
                     return "";
                 }
-                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                return Row[QcuuO].ToString();
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bas();
                 if ((((string)(value)) == "")) {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                    Row[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {
-                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                    Row[QcuuO] = value;
                 }
             }
         }

@@ -3,7 +3,7 @@ namespace Export.Data {
     
     /// <summary>
     /// Typed wrapper over one row of import settings, read and written through
-    /// __nbfcebf0c7665626a77e0be88 by column name. Most value properties follow one rule. A missing
+    /// Row by column name. Most value properties follow one rule. A missing
     /// value (DBNull) reads back as the property's default, and writing that default stores DBNull.
     /// So a column normally holds either DBNull or a non-default value. The properties that break
     /// this rule say so below.
@@ -136,13 +136,13 @@ namespace Export.Data {
                 // DBNull.Value.Equals is true only for DBNull itself. A missing value therefore
                 // returns the default instead of reaching the unboxing cast, which would throw on
                 // DBNull.
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 else {
                     // Unboxing works because the column was declared with
                     // typeof(ContentTypeOptions) in the constructor.
-                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.Row[this.columnName]));
                 }
             }
             set {
@@ -155,10 +155,10 @@ namespace Export.Data {
                 // as (ContentTypeOptions)0. The getter's two returns and this comparison must use
                 // the same value.
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -173,21 +173,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.bah();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.bah();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -202,21 +202,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 this.columnName = ImportMessages.bag();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.bag();
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -231,21 +231,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.baf();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.baf();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -263,11 +263,11 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 this.columnName = ImportMessages.bae();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.Row[this.columnName]));
                 }
             }
             set {
@@ -276,10 +276,10 @@ namespace Export.Data {
                 // A status of 5 is never stored. It becomes DBNull, and any other value, including
                 // 0, is stored as given.
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -293,21 +293,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.bad();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.bad();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -321,21 +321,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.bac();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.bac();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -350,21 +350,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 this.columnName = ImportMessages.bab();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.bab();
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -378,21 +378,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.baa();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.baa();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -406,21 +406,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azz();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azz();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -434,21 +434,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.azy();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azy();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -463,21 +463,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azx();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azx();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -491,21 +491,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azw();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azw();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -519,21 +519,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.azv();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azv();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -547,21 +547,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azu();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azu();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -575,21 +575,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azt();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azt();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -603,21 +603,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.azs();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azs();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -631,21 +631,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azr();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azr();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -659,21 +659,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azq();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azq();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -687,21 +687,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.azp();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azp();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -715,21 +715,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azo();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azo();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -743,21 +743,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azn();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azn();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -771,11 +771,11 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azm();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
@@ -783,7 +783,7 @@ namespace Export.Data {
                 this.columnName = ImportMessages.azm();
                 // Unlike most string setters, this one has no "" to DBNull mapping. "" is stored
                 // as "", yet the getter returns "" for both "" and DBNull.
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
         
@@ -796,11 +796,11 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azl();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
@@ -808,7 +808,7 @@ namespace Export.Data {
                 this.columnName = ImportMessages.azl();
                 // No "" to DBNull mapping here. A written "" stays in the column as "" instead of
                 // being cleared.
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
 
@@ -821,21 +821,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.azk();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azk();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -849,21 +849,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azj();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azj();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -877,21 +877,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azi();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azi();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -905,21 +905,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.azh();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azh();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -933,21 +933,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azg();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azg();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -961,21 +961,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azf();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azf();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -989,21 +989,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.cxy();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.cxy();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1017,21 +1017,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.aze();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.aze();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1045,21 +1045,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.azd();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azd();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1073,21 +1073,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.azc();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azc();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1101,21 +1101,21 @@ namespace Export.Data {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azb();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.azb();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1129,21 +1129,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.aza();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.aza();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1158,21 +1158,21 @@ namespace Export.Data {
                     return global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 }
                 this.columnName = ImportMessages.ayz();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 }
                 else {
-                    return ((global::Pelvera.Dockit.Importing.Model.FailSafeActionType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.FailSafeActionType)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayz();
                 if ((value == global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1186,21 +1186,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.ayy();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayy();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1215,21 +1215,21 @@ namespace Export.Data {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 this.columnName = ImportMessages.ayx();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 else {
-                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayx();
                 if ((value == ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1244,21 +1244,21 @@ namespace Export.Data {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 this.columnName = ImportMessages.ayw();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 else {
-                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayw();
                 if ((value == ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0)))) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1273,21 +1273,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.ayv();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayv();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1301,21 +1301,21 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.ayu();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayu();
                 if ((value == "")) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1330,21 +1330,21 @@ namespace Export.Data {
                     return global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 }
                 this.columnName = ImportMessages.ayt();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 }
                 else {
-                    return ((global::Pelvera.Dockit.Importing.Model.MetadataOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.MetadataOptions)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayt();
                 if ((value == global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1358,18 +1358,18 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.ays();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ays();
                 // No "" to DBNull mapping. A written "" is kept as "".
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
         
@@ -1382,18 +1382,18 @@ namespace Export.Data {
                     return "";
                 }
                 this.columnName = ImportMessages.ayr();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return "";
                 }
                 else {
-                    return ((string)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((string)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayr();
                 // No "" to DBNull mapping. A written "" is kept as "".
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
         
@@ -1406,21 +1406,21 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.ayq();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayq();
                 if ((value == false)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }
@@ -1434,11 +1434,11 @@ namespace Export.Data {
                     return false;
                 }
                 this.columnName = ImportMessages.ayp();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return false;
                 }
                 else {
-                    return ((bool)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((bool)(this.Row[this.columnName]));
                 }
             }
             set {
@@ -1446,7 +1446,7 @@ namespace Export.Data {
                 this.columnName = ImportMessages.ayp();
                 // False is stored as false rather than DBNull, so the column holds a value either
                 // way. The getter returns the same result in both cases.
-                this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                this.Row[this.columnName] = value;
             }
         }
 
@@ -1460,21 +1460,21 @@ namespace Export.Data {
                     return global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
                 }
                 this.columnName = ImportMessages.ayo();
-                if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
+                if ((global::System.DBNull.Value.Equals(this.Row[this.columnName]) == true)) {
                     return global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
                 }
                 else {
-                    return ((global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType)(this.Row[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayo();
                 if ((value == global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault)) {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
+                    this.Row[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
-                    this.__nbfcebf0c7665626a77e0be88[this.columnName] = value;
+                    this.Row[this.columnName] = value;
                 }
             }
         }

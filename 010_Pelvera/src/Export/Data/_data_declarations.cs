@@ -35,10 +35,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bda();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return "";
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[QcuuO].ToString();
 
 }set{
 
@@ -48,9 +48,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bda();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public string SecondaryText {get {
 
@@ -59,10 +59,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bcz();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return "";
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[QcuuO].ToString();
 
 }set{
 
@@ -71,9 +71,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bcz();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 #endregion
 }
@@ -106,10 +106,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bcu();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -118,9 +118,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bcu();
 if (value == true) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 /// <summary>
 /// The default is false, so only true is stored. The else branch writes the literal true, which is
@@ -133,10 +133,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bct();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -145,9 +145,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bct();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[QcuuO] = true;
 }}
 /// <summary>
 /// As with IsVisible, true is the default and is kept as an empty cell.
@@ -159,10 +159,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bcs();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -171,9 +171,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bcs();
 if (value == true) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public bool IsPinned {get {
 
@@ -182,10 +182,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bcr();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -194,9 +194,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bcr();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[QcuuO] = true;
 }}
 public bool IsSelected {get {
 
@@ -205,10 +205,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bcq();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -217,9 +217,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bcq();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[QcuuO] = true;
 }}
 /// <summary>
 /// Uses the same column name source as MoveRuleTable.SkipExisting, but the default here is false.
@@ -231,10 +231,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbj();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -243,9 +243,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbj();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = true;
+	Row[QcuuO] = true;
 }}
 public string Title {get {
 
@@ -254,10 +254,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbb();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return "";
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[QcuuO].ToString();
 
 }set{
 
@@ -266,9 +266,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbb();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public int Priority {get {
 
@@ -277,13 +277,13 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bcp();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return 0;
 else {
 	int precedence;
 	// The column holds text, so the stored number is parsed back. Text that does not parse as an
 	// int leaves precedence at 0, the same result as an empty cell.
-	int.TryParse(__nbfcebf0c7665626a77e0be88[QcuuO].ToString(),out precedence);
+	int.TryParse(Row[QcuuO].ToString(),out precedence);
 	return precedence;
 }
 }set{
@@ -295,9 +295,9 @@ QcuuO = ImportMessages.bcp();
 // Zero and negatives are never stored. Setting -5 empties the cell, and the getter then returns 0,
 // not -5.
 if (value <= 0 ) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 #endregion
 }
@@ -328,10 +328,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbr();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return false;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -340,9 +340,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbr();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public bool IsVerified {get {
 
@@ -351,10 +351,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbq();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -363,9 +363,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbq();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 #endregion
 }
@@ -395,10 +395,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbl();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
 else
-    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+    return Row[QcuuO].ToString();
 
 }set{
 
@@ -407,9 +407,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbl();
 if (value == "") 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public MoveRuleTable.MoveOptions MoveMode {get {
 
@@ -418,10 +418,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbk();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return MoveRuleTable.MoveOptions.DoNotMove;
 else
-    return (MoveRuleTable.MoveOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (MoveRuleTable.MoveOptions)Row[QcuuO];
 
 }set{
 
@@ -431,9 +431,9 @@ __n444fcef151d2d7ece3fc9587();
 QcuuO = ImportMessages.bbk();
 // DoNotMove is the default and is kept as an empty cell.
 if (value == MoveRuleTable.MoveOptions.DoNotMove) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+	Row[QcuuO] = DBNull.Value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public bool SkipExisting {get {
 
@@ -442,10 +442,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbj();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -454,9 +454,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbj();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public bool KeepSource {get {
 
@@ -465,10 +465,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbi();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -477,9 +477,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbi();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 public bool IsEnabled {get {
 
@@ -488,10 +488,10 @@ if (!__n454c6f140f66666ed64a6c90())
 
 // Get column name
 QcuuO = ImportMessages.bbh();
-if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+if (DBNull.Value.Equals(Row[QcuuO]))
 	return true;
 else
-    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+    return (bool)Row[QcuuO];
 
 }set{
 
@@ -500,9 +500,9 @@ __n444fcef151d2d7ece3fc9587();
 // Get column name
 QcuuO = ImportMessages.bbh();
 if (value == false) 
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 else
-	__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+	Row[QcuuO] = value;
 }}
 #endregion
 }
