@@ -930,7 +930,7 @@ namespace MetadataImport
 			{				
 				// With no current row, every getter returns its default instead of reading a
 				// column: the FileInspector value, DoNotMove, or true.
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return "";				
 				QcuuO = ResourceStrings.azi();				
 				if(System.DBNull.Value.Equals(Row[QcuuO]))					
@@ -953,7 +953,7 @@ namespace MetadataImport
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return MoveRuleTable.MoveOptions.DoNotMove;				
 				QcuuO = ResourceStrings.azh();				
 				if(System.DBNull.Value.Equals(Row[QcuuO]))					
@@ -976,7 +976,7 @@ namespace MetadataImport
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return true;								
 				QcuuO = ResourceStrings.azg();				
 				// A DBNull column and a missing row both read as true.
@@ -999,7 +999,7 @@ namespace MetadataImport
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return true;								
 				QcuuO = ResourceStrings.azf();				
 				if(System.DBNull.Value.Equals(Row[QcuuO]))					
@@ -1020,7 +1020,7 @@ namespace MetadataImport
 		{			
 			get			
 			{				
-				if(!__n454c6f140f66666ed64a6c90())					
+				if(!HasRow())					
 					return true;								
 				QcuuO = ResourceStrings.aze();				
 				if(System.DBNull.Value.Equals(Row[QcuuO]))					

@@ -48,11 +48,6 @@ namespace Contracts
             return rowExists;
         }
 
-        protected bool __n454c6f140f66666ed64a6c90()
-        {
-            return rowExists;
-        }
-
         /// <summary>Adds the working row when the table holds none.</summary>
         protected void EnsureRow()
         {

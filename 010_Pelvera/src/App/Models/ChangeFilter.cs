@@ -30,7 +30,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
@@ -54,7 +54,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
@@ -78,7 +78,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
@@ -102,7 +102,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
@@ -126,7 +126,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
@@ -154,7 +154,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 				}

@@ -101,14 +101,14 @@ internal System.Data.DataTable SchemaTable {
     }
 /// <summary>
 /// Pattern used by the properties below. The getter returns the default, here UseDefault, without
-/// touching the row when __n454c6f140f66666ed64a6c90() returns false. Otherwise it returns the
+/// touching the row when HasRow() returns false. Otherwise it returns the
 /// default when the cell is DBNull, and the stored value in any other case.
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
     get {
         // This check runs before QcuuO is set or the row is read, so a false result leaves QcuuO
         // unchanged.
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
@@ -144,7 +144,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
 /// </summary>
 public string ContentTypeName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -172,7 +172,7 @@ public string ContentTypeName {
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
@@ -195,7 +195,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
     }
 public string ParentContentTypeName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -222,7 +222,7 @@ public string ParentContentTypeName {
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
@@ -245,7 +245,7 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
     }
 public string ApprovalComment {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -268,7 +268,7 @@ public string ApprovalComment {
     }
 public string ApprovalReviewer {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -291,7 +291,7 @@ public string ApprovalReviewer {
     }
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalStatus {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
@@ -314,7 +314,7 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalSta
     }
 public string SecondaryApprovalComment {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -337,7 +337,7 @@ public string SecondaryApprovalComment {
     }
 public string ApprovalWorkflowName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -364,7 +364,7 @@ public string ApprovalWorkflowName {
 /// </summary>
 public bool IsContentTypeHidden {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -393,7 +393,7 @@ public bool IsContentTypeHidden {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
@@ -419,7 +419,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
 /// </summary>
 public string CreatedDateFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -445,7 +445,7 @@ public string CreatedDateFormula {
 /// </summary>
 public bool IsCreatedDateLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -471,7 +471,7 @@ public bool IsCreatedDateLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
@@ -494,7 +494,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
     }
 public string ModifiedDateFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -517,7 +517,7 @@ public string ModifiedDateFormula {
     }
 public bool IsModifiedDateLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -544,7 +544,7 @@ public bool IsModifiedDateLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
@@ -567,7 +567,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
     }
 public string ModifiedByFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -590,7 +590,7 @@ public string ModifiedByFormula {
     }
 public bool IsModifiedByLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -616,7 +616,7 @@ public bool IsModifiedByLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
@@ -639,7 +639,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
     }
 public string CreatedByFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -666,7 +666,7 @@ public string CreatedByFormula {
 /// </summary>
 public string DocumentNumberFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -693,7 +693,7 @@ public string DocumentNumberFormula {
 /// </summary>
 public string DocumentNumberPrefix {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -718,7 +718,7 @@ public string DocumentNumberPrefix {
 /// </summary>
 public bool IsDocumentNumberLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -745,7 +745,7 @@ public bool IsDocumentNumberLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
@@ -771,7 +771,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
 /// </summary>
 public string RetentionFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -794,7 +794,7 @@ public string RetentionFormula {
     }
 public bool IsRetentionLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -820,7 +820,7 @@ public bool IsRetentionLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
@@ -843,7 +843,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
     }
 public string ExpirationFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -866,7 +866,7 @@ public string ExpirationFormula {
     }
 public bool IsExpirationLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -892,7 +892,7 @@ public bool IsExpirationLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
@@ -915,7 +915,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
     }
 public string StatusFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -938,7 +938,7 @@ public string StatusFormula {
     }
 public bool IsStatusLocked {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -965,7 +965,7 @@ public bool IsStatusLocked {
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
@@ -988,7 +988,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
     }
 public string OwnerFormula {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -1014,7 +1014,7 @@ public string OwnerFormula {
 /// </summary>
 public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
         }
         else {
@@ -1040,7 +1040,7 @@ public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
 /// </summary>
 public string FailSafeValue {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -1067,7 +1067,7 @@ public string FailSafeValue {
 /// </summary>
 public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQueryType {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
         }
         else {
@@ -1094,7 +1094,7 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
 /// </summary>
 public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUserIdQueryType {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
         }
         else {
@@ -1120,7 +1120,7 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUse
 /// </summary>
 public string MetadataXmlElement {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -1146,7 +1146,7 @@ public string MetadataXmlElement {
 /// </summary>
 public string MetadataXmlRoot {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -1172,7 +1172,7 @@ public string MetadataXmlRoot {
 /// </summary>
 public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
         }
         else {
@@ -1199,7 +1199,7 @@ public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
 /// </summary>
 public string MetadataSourceName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -1223,7 +1223,7 @@ public string MetadataSourceName {
 /// </summary>
 public string MetadataTargetName {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return "";
         }
         else {
@@ -1247,7 +1247,7 @@ public string MetadataTargetName {
 /// </summary>
 public bool IsMetadataImportEnabled {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -1274,7 +1274,7 @@ public bool IsMetadataImportEnabled {
 /// </summary>
 public bool IsMetadataOverwriteEnabled {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return false;
         }
         else {
@@ -1300,7 +1300,7 @@ public bool IsMetadataOverwriteEnabled {
 /// </summary>
 public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInFieldAppendMode {
     get {
-        if (__n454c6f140f66666ed64a6c90()==false) {
+        if (HasRow()==false) {
             return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
         }
         else {

@@ -20,7 +20,7 @@ namespace App.Models {
         
         public string Key {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return global::System.String.Empty;
                 }
                 else {
@@ -47,7 +47,7 @@ namespace App.Models {
         
         public string Value {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return global::System.String.Empty;
                 }
                 else {
@@ -105,7 +105,7 @@ namespace App.Models {
         
         public bool IsEnabled {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return true;
                 }
                 else {
@@ -132,7 +132,7 @@ namespace App.Models {
         
         public int Level {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return 1;
                 }
                 else {
@@ -159,7 +159,7 @@ namespace App.Models {
 
         public bool IsVisible {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return false;
                 }
                 else {
@@ -186,7 +186,7 @@ namespace App.Models {
         
         public bool IsActive {
             get {
-                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((this.HasRow() == false)) {
                     return true;
                 }
                 else {

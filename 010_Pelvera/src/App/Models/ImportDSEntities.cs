@@ -79,10 +79,10 @@ namespace App.Models {
         ///<summary>get/set the name of the column</summary>
         public string ColumnName
         {
-            // The pattern for every accessor: if __n454c6f140f66666ed64a6c90() is false, the
+            // The pattern for every accessor: if HasRow() is false, the
             // getter returns the default without indexing Row.
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 // QcuuO is an instance field reused by every accessor. It is always assigned right
                 // before the indexer reads or writes with it.
                 QcuuO = Messages.cxz();
@@ -114,7 +114,7 @@ namespace App.Models {
         {
             get
             {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.cxy();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -138,7 +138,7 @@ namespace App.Models {
         {
             get {
                 // When nothing is set, ImportAll is the value.
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 QcuuO = Messages.cxx();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -164,7 +164,7 @@ namespace App.Models {
         public string AttributeName
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.cxw();
 
                 // DBNull is checked before the (string) cast, so an unset cell never reaches the
@@ -188,7 +188,7 @@ namespace App.Models {
         public string AttributeValue
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.cxv();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -207,7 +207,7 @@ namespace App.Models {
         public string AttributeNamespace
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.ddp();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -226,7 +226,7 @@ namespace App.Models {
         public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInAppendMode
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
                 QcuuO = Messages.dph();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -250,7 +250,7 @@ namespace App.Models {
         public Pelvera.Dockit.Importing.Model.ColumnMappingOptions ColumnMappingMode
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
                 QcuuO = Messages.ddo();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -274,7 +274,7 @@ namespace App.Models {
         public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
+                if (!HasRow()) return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
                 QcuuO = Messages.cya();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -298,7 +298,7 @@ namespace App.Models {
         public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
+                if (!HasRow()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 QcuuO = Messages.ddm();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -325,7 +325,7 @@ namespace App.Models {
                 {
                     // Any exception in this block, not only a missing column, makes the getter
                     // return true.
-                    if (!__n454c6f140f66666ed64a6c90()) return true;
+                    if (!HasRow()) return true;
                     QcuuO = Messages.ddl();
 
                     // An unset cell means true. Only an explicitly stored false turns import off.
@@ -354,7 +354,7 @@ namespace App.Models {
         public bool ShouldOverwrite
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return true;
+                if (!HasRow()) return true;
                 QcuuO = Messages.cxt();
 
                 // As with ShouldImport, unset reads as true.
@@ -443,7 +443,7 @@ namespace App.Models {
         public CheckinCommentsOptions CheckinComments
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return CheckinCommentsOptions.None;
+                if (!HasRow()) return CheckinCommentsOptions.None;
                 QcuuO = Messages.dct();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -467,7 +467,7 @@ namespace App.Models {
         public ExistingFileSettingsOptions ExistingFileSettings
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return ExistingFileSettingsOptions.DontOverwrite;
+                if (!HasRow()) return ExistingFileSettingsOptions.DontOverwrite;
                 QcuuO = Messages.dcs();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -491,7 +491,7 @@ namespace App.Models {
         public CheckedOutUserOptions CheckedOutUser
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return CheckedOutUserOptions.LeaveAsIs;
+                if (!HasRow()) return CheckedOutUserOptions.LeaveAsIs;
                 QcuuO = Messages.dcr();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -515,7 +515,7 @@ namespace App.Models {
         public DocumentStatusOptions DocumentStatus
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return DocumentStatusOptions.CheckIn;
+                if (!HasRow()) return DocumentStatusOptions.CheckIn;
                 QcuuO = Messages.dcq();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -538,7 +538,7 @@ namespace App.Models {
         public string Title
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.dcb();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -562,7 +562,7 @@ namespace App.Models {
         public int MajorVersion
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return 0;
+                if (!HasRow()) return 0;
                 QcuuO = Messages.dcp();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -593,7 +593,7 @@ namespace App.Models {
         public bool IsMajorVersion
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return false;
+                if (!HasRow()) return false;
                 QcuuO = Messages.dco();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -621,7 +621,7 @@ namespace App.Models {
                 try
                 {
                     // Any exception here yields false, the same value an unset cell gives.
-                    if (!__n454c6f140f66666ed64a6c90()) return false;
+                    if (!HasRow()) return false;
                     QcuuO = Messages.dcn();
 
                     if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -649,7 +649,7 @@ namespace App.Models {
         public string ContentType
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.cqv();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -675,7 +675,7 @@ namespace App.Models {
             get {
                 // When unset, the value is Messages.ckh(), not "". It is the only string property
                 // here whose default is not empty.
-                if (!__n454c6f140f66666ed64a6c90()) return Messages.ckh();
+                if (!HasRow()) return Messages.ckh();
                 QcuuO = Messages.dcm();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -700,7 +700,7 @@ namespace App.Models {
                 long maxFileSize = 1;
                 try
                 {
-                    if (!__n454c6f140f66666ed64a6c90()) return maxFileSize;
+                    if (!HasRow()) return maxFileSize;
                     QcuuO = Messages.dcl();
 
                     if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -732,7 +732,7 @@ namespace App.Models {
         public string TargetPath
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.dck();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))
@@ -756,7 +756,7 @@ namespace App.Models {
         public string SourcePath
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return "";
+                if (!HasRow()) return "";
                 QcuuO = Messages.dcj();
 
                 if (System.DBNull.Value.Equals(Row[QcuuO]))

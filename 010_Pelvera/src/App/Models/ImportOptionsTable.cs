@@ -33,7 +33,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}
@@ -56,7 +56,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}
@@ -79,7 +79,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}

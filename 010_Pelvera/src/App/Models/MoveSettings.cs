@@ -32,7 +32,7 @@ namespace App.Models
             get
             {
                 // If this base check fails, no row is read and the default is returned.
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
                     // QcuuO is shared by every accessor, so each one sets its own key just before
@@ -81,7 +81,7 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
                     QcuuO = Messages.cwk();
@@ -127,7 +127,7 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
                     QcuuO = Messages.cwj();
@@ -170,7 +170,7 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
                     QcuuO = Messages.cwi();
@@ -210,7 +210,7 @@ namespace App.Models
         {
             get
             {
-                if (base.__n454c6f140f66666ed64a6c90())
+                if (base.HasRow())
                 {
 
                     QcuuO = Messages.cwh();

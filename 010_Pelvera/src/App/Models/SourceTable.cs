@@ -52,7 +52,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
@@ -79,7 +79,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
@@ -106,7 +106,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
@@ -130,7 +130,7 @@ namespace App.Models
 			}
 		}
 		/// <summary>
-		/// Unlike the other getters, this one does not call __n454c6f140f66666ed64a6c90 first and
+		/// Unlike the other getters, this one does not call HasRow first and
 		/// reads the row directly. It returns cwu when cwt is unset or true. Otherwise it returns
 		/// the quoted Label between cwv and cww, or "" when Label is empty.
 		/// </summary>
@@ -160,7 +160,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return true;
 				}
@@ -178,7 +178,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return false;
 				}
@@ -196,7 +196,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return "";
 				}
@@ -223,7 +223,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return false;
 				}
@@ -245,7 +245,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return StsProvider.Tenant;
 				}
@@ -276,7 +276,7 @@ namespace App.Models
 		{
 			get
 			{
-				if (!this.__n454c6f140f66666ed64a6c90())
+				if (!this.HasRow())
 				{
 					return SPAuthenticationMode.Office365Authentication;
 				}

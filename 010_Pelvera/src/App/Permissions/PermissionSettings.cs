@@ -43,7 +43,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return NTFSMappingOptions.DoNotAssignNTFSPermissions;
 				}
@@ -71,7 +71,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return LevelofAssignment.Item;
 				}
@@ -99,7 +99,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return AssignmentOption.RespectiveLevels;
 				}
@@ -127,7 +127,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return BreakInheritanceOptions.Break;
 				}
@@ -155,7 +155,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return BreakInheritanceandAssignOptions.List;
 				}
@@ -183,7 +183,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return ConsolidateandAssignOptions.List;
 				}
@@ -211,7 +211,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return SharePermissionsOptions.AssignNTFS;
 				}
@@ -239,7 +239,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return PermissionsExistingOptions.Skip;
 				}
@@ -267,7 +267,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return SharePermissionAssignmentLevels.List;
 				}
@@ -295,7 +295,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return GrantPermissionsOption.Always;
 				}
@@ -323,7 +323,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return true;
 				}
@@ -347,7 +347,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return false;
 				}
@@ -371,7 +371,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
@@ -394,7 +394,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
@@ -417,7 +417,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
@@ -440,7 +440,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}
@@ -463,7 +463,7 @@ namespace App.Permissions
 		{
 			get
 			{
-				if (!base.__n454c6f140f66666ed64a6c90())
+				if (!base.HasRow())
 				{
 					return "";
 				}

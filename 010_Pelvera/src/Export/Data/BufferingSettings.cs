@@ -44,9 +44,9 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions CheckinComments {
             get {
-                // When __n454c6f140f66666ed64a6c90() returns false, every getter returns its
+                // When HasRow() returns false, every getter returns its
                 // default without touching the row.
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
                 QcuuO = FieldNames.bbf();
@@ -74,7 +74,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions ExistingFileSettings {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
                 QcuuO = FieldNames.bbe();
@@ -101,7 +101,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions CheckedOutUser {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
                 QcuuO = FieldNames.bbd();
@@ -124,12 +124,12 @@ namespace Export.Data {
         
         /// <summary>
         /// An empty cell reads as CheckIn, and the setter stores CheckIn as an empty cell, so
-        /// CheckIn survives a round trip. When __n454c6f140f66666ed64a6c90() returns false, this
+        /// CheckIn survives a round trip. When HasRow() returns false, this
         /// getter returns CheckIn too.
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions DocumentStatus {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
                 QcuuO = FieldNames.bbc();
@@ -158,7 +158,7 @@ namespace Export.Data {
         /// </summary>
         public string Label {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
                 QcuuO = FieldNames.bbb();
@@ -185,7 +185,7 @@ namespace Export.Data {
         /// </summary>
         public int Version {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return 0;
                 }
                 QcuuO = FieldNames.bba();
@@ -213,7 +213,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsPublished {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return false;
                 }
                 QcuuO = FieldNames.baz();
@@ -241,7 +241,7 @@ namespace Export.Data {
         public bool IsHidden {
             get {
                 try  {
-                    if (!(__n454c6f140f66666ed64a6c90())) {
+                    if (!(HasRow())) {
                         return false;
                     }
                     QcuuO = FieldNames.bay();
@@ -263,7 +263,7 @@ namespace Export.Data {
         
         public string Author {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
                 QcuuO = FieldNames.bax();
@@ -285,13 +285,13 @@ namespace Export.Data {
         }
         
         /// <summary>
-        /// An empty cell, or a false __n454c6f140f66666ed64a6c90(), yields FieldNames.baw(). The
+        /// An empty cell, or a false HasRow(), yields FieldNames.baw(). The
         /// setter does not turn "" into an empty cell, so a stored "" reads back as "", not as that
         /// default.
         /// </summary>
         public string FolderPath {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return FieldNames.baw();
                 }
                 QcuuO = FieldNames.bav();
@@ -315,7 +315,7 @@ namespace Export.Data {
             get {
                 long i = ((long)(1));
                 try  {
-                    if (!(__n454c6f140f66666ed64a6c90())) {
+                    if (!(HasRow())) {
                         return ((long)(1));
                     }
                     QcuuO = FieldNames.bau();
@@ -343,7 +343,7 @@ namespace Export.Data {
         
         public string Keywords {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
                 QcuuO = FieldNames.bat();
@@ -366,7 +366,7 @@ namespace Export.Data {
         
         public string Category {
             get {
-                if (!(__n454c6f140f66666ed64a6c90())) {
+                if (!(HasRow())) {
                     return "";
                 }
                 QcuuO = FieldNames.bas();

@@ -126,10 +126,10 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
             get {
-                // When base.__n454c6f140f66666ed64a6c90() returns false, the row is not read and
+                // When base.HasRow() returns false, the row is not read and
                 // the default is returned. Every getter in this class opens with this check and
                 // returns the same default as its DBNull branch.
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 this.columnName = ImportMessages.bai();
@@ -169,7 +169,7 @@ namespace Export.Data {
         /// </summary>
         public string ContentTypeName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.bah();
@@ -198,7 +198,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0));
                 }
                 this.columnName = ImportMessages.bag();
@@ -227,7 +227,7 @@ namespace Export.Data {
         /// </summary>
         public string ParentContentTypeName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.baf();
@@ -257,7 +257,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     // Same value as the DBNull branch and the setter comparison. All three must
                     // change together.
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
@@ -289,7 +289,7 @@ namespace Export.Data {
         /// </summary>
         public string ApprovalStatusName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.bad();
@@ -317,7 +317,7 @@ namespace Export.Data {
         /// </summary>
         public string ApprovalStatusNote {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.bac();
@@ -346,7 +346,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions PreviousApprovalStatus {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5));
                 }
                 this.columnName = ImportMessages.bab();
@@ -374,7 +374,7 @@ namespace Export.Data {
         /// </summary>
         public string PreviousApprovalNote {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.baa();
@@ -402,7 +402,7 @@ namespace Export.Data {
         /// </summary>
         public string Description {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azz();
@@ -430,7 +430,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsInherited {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azy();
@@ -459,7 +459,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azx();
@@ -487,7 +487,7 @@ namespace Export.Data {
         /// </summary>
         public string CreatedDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azw();
@@ -515,7 +515,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsCreatedDateUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azv();
@@ -543,7 +543,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azu();
@@ -571,7 +571,7 @@ namespace Export.Data {
         /// </summary>
         public string ModifiedDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azt();
@@ -599,7 +599,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsModifiedDateUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azs();
@@ -627,7 +627,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions ExpiryDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azr();
@@ -655,7 +655,7 @@ namespace Export.Data {
         /// </summary>
         public string ExpiryDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azq();
@@ -683,7 +683,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsExpiryDateUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azp();
@@ -711,7 +711,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions ReviewDateUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azo();
@@ -739,7 +739,7 @@ namespace Export.Data {
         /// </summary>
         public string ReviewDateSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azn();
@@ -767,7 +767,7 @@ namespace Export.Data {
         /// </summary>
         public string ReviewNote {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azm();
@@ -792,7 +792,7 @@ namespace Export.Data {
         /// </summary>
         public string ReviewOwner {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azl();
@@ -817,7 +817,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsReviewOwnerUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azk();
@@ -845,7 +845,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azj();
@@ -873,7 +873,7 @@ namespace Export.Data {
         /// </summary>
         public string OwnerSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azi();
@@ -901,7 +901,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsOwnerUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azh();
@@ -929,7 +929,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions EditorUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azg();
@@ -957,7 +957,7 @@ namespace Export.Data {
         /// </summary>
         public string EditorSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azf();
@@ -985,7 +985,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsEditorUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.cxy();
@@ -1013,7 +1013,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions ApproverUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.aze();
@@ -1041,7 +1041,7 @@ namespace Export.Data {
         /// </summary>
         public string ApproverSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.azd();
@@ -1069,7 +1069,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsApproverUpdated {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.azc();
@@ -1097,7 +1097,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions ContributorUpdate {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0));
                 }
                 this.columnName = ImportMessages.azb();
@@ -1125,7 +1125,7 @@ namespace Export.Data {
         /// </summary>
         public string ContributorSource {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.aza();
@@ -1154,7 +1154,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 }
                 this.columnName = ImportMessages.ayz();
@@ -1182,7 +1182,7 @@ namespace Export.Data {
         /// </summary>
         public string FailSafeDetail {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayy();
@@ -1211,7 +1211,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQueryType {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 this.columnName = ImportMessages.ayx();
@@ -1240,7 +1240,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType SecondaryUserIdQueryType {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0));
                 }
                 this.columnName = ImportMessages.ayw();
@@ -1269,7 +1269,7 @@ namespace Export.Data {
         /// </summary>
         public string ElementName {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayv();
@@ -1297,7 +1297,7 @@ namespace Export.Data {
         /// </summary>
         public string ElementTitle {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayu();
@@ -1326,7 +1326,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOption {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 }
                 this.columnName = ImportMessages.ayt();
@@ -1354,7 +1354,7 @@ namespace Export.Data {
         /// </summary>
         public string MetadataLabel {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ays();
@@ -1378,7 +1378,7 @@ namespace Export.Data {
         /// </summary>
         public string MetadataKey {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return "";
                 }
                 this.columnName = ImportMessages.ayr();
@@ -1402,7 +1402,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsMetadataRequired {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.ayq();
@@ -1430,7 +1430,7 @@ namespace Export.Data {
         /// </summary>
         public bool IsMetadataHidden {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return false;
                 }
                 this.columnName = ImportMessages.ayp();
@@ -1456,7 +1456,7 @@ namespace Export.Data {
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInAppendMode {
             get {
-                if ((base.__n454c6f140f66666ed64a6c90() == false)) {
+                if ((base.HasRow() == false)) {
                     return global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
                 }
                 this.columnName = ImportMessages.ayo();

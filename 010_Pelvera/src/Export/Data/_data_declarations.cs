@@ -28,9 +28,9 @@ public System.Data.DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc9
 #region Accessor Methods
 public string PrimaryText {get {
 
-// When __n454c6f140f66666ed64a6c90() returns false, the getter gives the default without reading
+// When HasRow() returns false, the getter gives the default without reading
 // the row. Every getter below keeps this rule, each with its own default.
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return "";
 
 // Get column name
@@ -54,7 +54,7 @@ else
 }}
 public string SecondaryText {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return "";
 
 // Get column name
@@ -101,7 +101,7 @@ internal DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
 /// </summary>
 public bool IsVisible {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
@@ -128,7 +128,7 @@ else
 /// </summary>
 public bool IsLocked {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
@@ -154,7 +154,7 @@ else
 /// </summary>
 public bool IsExpanded {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
@@ -177,7 +177,7 @@ else
 }}
 public bool IsPinned {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
@@ -200,7 +200,7 @@ else
 }}
 public bool IsSelected {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
@@ -226,7 +226,7 @@ else
 /// </summary>
 public bool IsHighlighted {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
@@ -249,7 +249,7 @@ else
 }}
 public string Title {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return "";
 
 // Get column name
@@ -272,7 +272,7 @@ else
 }}
 public int Priority {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return 0;
 
 // Get column name
@@ -323,7 +323,7 @@ public CustomPropertyAccessor Details {get {
 return base.KAtjC;}}
 public bool IsCompressed {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return false;
 
 // Get column name
@@ -346,7 +346,7 @@ else
 }}
 public bool IsVerified {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
@@ -390,7 +390,7 @@ public System.Data.DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc9
 /// </summary>
 public string Path {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
 
 // Get column name
@@ -413,7 +413,7 @@ else
 }}
 public MoveRuleTable.MoveOptions MoveMode {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return MoveRuleTable.MoveOptions.DoNotMove;
 
 // Get column name
@@ -437,7 +437,7 @@ else
 }}
 public bool SkipExisting {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
@@ -460,7 +460,7 @@ else
 }}
 public bool KeepSource {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
@@ -483,7 +483,7 @@ else
 }}
 public bool IsEnabled {get {
 
-if (!__n454c6f140f66666ed64a6c90())			
+if (!HasRow())			
     return true;
 
 // Get column name
