@@ -939,7 +939,7 @@ namespace MetadataImport
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
+				EnsureRow();				
 				QcuuO = ResourceStrings.azi();				
 				// An empty name is stored as DBNull, which reads back as the FileInspector value
 				// rather than as an empty string.
@@ -962,7 +962,7 @@ namespace MetadataImport
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
+				EnsureRow();				
 				QcuuO = ResourceStrings.azh();				
 				// DoNotMove is stored as DBNull, which the getter maps back to DoNotMove, so the
 				// value round-trips.
@@ -986,7 +986,7 @@ namespace MetadataImport
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
+				EnsureRow();				
 				QcuuO = ResourceStrings.azg();				
 				// False is stored as a value and not as DBNull, because DBNull reads back as true.
 				if(value == false)					
@@ -1008,7 +1008,7 @@ namespace MetadataImport
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
+				EnsureRow();				
 				QcuuO = ResourceStrings.azf();				
 				if(value == false)					
 					Row[QcuuO] = value;				
@@ -1029,7 +1029,7 @@ namespace MetadataImport
 			}			
 			set			
 			{				
-				__n444fcef151d2d7ece3fc9587();				
+				EnsureRow();				
 				QcuuO = ResourceStrings.aze();				
 				if(value == false)					
 					Row[QcuuO] = value;				

@@ -54,11 +54,6 @@ namespace Contracts
             checkAndCreateRow();
         }
 
-        protected void __n444fcef151d2d7ece3fc9587()
-        {
-            checkAndCreateRow();
-        }
-
         /// <summary>An accessor a table keeps beside its row (CustomPropertySource's custom properties).</summary>
         protected Export.Data.CustomPropertyAccessor KAtjC { get; set; }
 

@@ -39,7 +39,7 @@ namespace App.Models
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.dep();
 				if (!value)
 				{
@@ -63,7 +63,7 @@ namespace App.Models
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.deo();
 				if (!value)
 				{
@@ -87,7 +87,7 @@ namespace App.Models
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.den();
 				if (!value)
 				{
@@ -111,7 +111,7 @@ namespace App.Models
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.dem();
 				if (!value)
 				{
@@ -139,7 +139,7 @@ namespace App.Models
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.bxq();
 				if (value == "")
 				{
@@ -167,7 +167,7 @@ namespace App.Models
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.del();
 				this.Row[this.QcuuO] = value;
 			}

@@ -126,9 +126,9 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
             }
         }
     set {
-        // __n444fcef151d2d7ece3fc9587() is called before the column name is set and before the row
+        // EnsureRow() is called before the column name is set and before the row
         // is written. Every setter keeps this order.
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czn();
         // UseDefault is stored as DBNull rather than as the enum value. Example: setting ContentType
         // to UseDefault leaves the cell DBNull, and the getter then returns UseDefault. If the default
@@ -159,7 +159,7 @@ public string ContentTypeName {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czm();
         // Only the exact empty string becomes DBNull. "" and an unset cell both read back as "".
         if (value=="") Row[QcuuO]=System.DBNull.Value;
@@ -186,7 +186,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czl();
         if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[QcuuO]=System.DBNull.Value;
         else
@@ -209,7 +209,7 @@ public string ParentContentTypeName {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czk();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -236,7 +236,7 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czj();
         if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -259,7 +259,7 @@ public string ApprovalComment {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czi();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -282,7 +282,7 @@ public string ApprovalReviewer {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czh();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -305,7 +305,7 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalSta
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czg();
         if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -328,7 +328,7 @@ public string SecondaryApprovalComment {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czf();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -351,7 +351,7 @@ public string ApprovalWorkflowName {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cze();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -380,7 +380,7 @@ public bool IsContentTypeHidden {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czd();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -407,7 +407,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czc();
         if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -433,7 +433,7 @@ public string CreatedDateFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.czb();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -459,7 +459,7 @@ public bool IsCreatedDateLocked {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cza();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -485,7 +485,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyz();
         if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -508,7 +508,7 @@ public string ModifiedDateFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyy();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -531,7 +531,7 @@ public bool IsModifiedDateLocked {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyx();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -558,7 +558,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyw();
         if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -581,7 +581,7 @@ public string ModifiedByFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyv();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -604,7 +604,7 @@ public bool IsModifiedByLocked {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyu();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -630,7 +630,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyt();
         if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -653,7 +653,7 @@ public string CreatedByFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cys();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -680,7 +680,7 @@ public string DocumentNumberFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyr();
         // The value is stored as given, with no mapping to DBNull. An empty string is kept as ""
         // in the cell, so the row differs from an unset one even though both read back as "".
@@ -707,7 +707,7 @@ public string DocumentNumberPrefix {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyq();
         // Stored as given, so "" occupies the cell instead of leaving it DBNull.
         Row[QcuuO]=value;
@@ -732,7 +732,7 @@ public bool IsDocumentNumberLocked {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyp();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -759,7 +759,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyo();
         if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -785,7 +785,7 @@ public string RetentionFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyn();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -808,7 +808,7 @@ public bool IsRetentionLocked {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cym();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -834,7 +834,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyl();
         if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -857,7 +857,7 @@ public string ExpirationFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyk();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -880,7 +880,7 @@ public bool IsExpirationLocked {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyj();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -906,7 +906,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyi();
         if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -929,7 +929,7 @@ public string StatusFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyh();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -952,7 +952,7 @@ public bool IsStatusLocked {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyg();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -979,7 +979,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyf();
         if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
         else
@@ -1002,7 +1002,7 @@ public string OwnerFormula {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cye();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -1028,7 +1028,7 @@ public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyd();
         if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) Row[QcuuO]=System.DBNull.Value;
         else
@@ -1054,7 +1054,7 @@ public string FailSafeValue {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyc();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -1081,7 +1081,7 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cyb();
         if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[QcuuO]=System.DBNull.Value;
         else
@@ -1108,7 +1108,7 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUse
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cya();
         if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[QcuuO]=System.DBNull.Value;
         else
@@ -1134,7 +1134,7 @@ public string MetadataXmlElement {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cxz();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -1160,7 +1160,7 @@ public string MetadataXmlRoot {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cxy();
         if (value=="") Row[QcuuO]=System.DBNull.Value;
         else
@@ -1186,7 +1186,7 @@ public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cxx();
         if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) Row[QcuuO]=System.DBNull.Value;
         else
@@ -1213,7 +1213,7 @@ public string MetadataSourceName {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cxw();
         Row[QcuuO]=value;
         }
@@ -1237,7 +1237,7 @@ public string MetadataTargetName {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cxv();
         Row[QcuuO]=value;
         }
@@ -1261,7 +1261,7 @@ public bool IsMetadataImportEnabled {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cxu();
         if (value==false) Row[QcuuO]=System.DBNull.Value;
         else
@@ -1288,7 +1288,7 @@ public bool IsMetadataOverwriteEnabled {
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.cxt();
         // Written without the default-to-DBNull mapping the other bool setters use.
         Row[QcuuO]=value;
@@ -1314,7 +1314,7 @@ public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInFieldAppendMod
             }
         }
     set {
-        __n444fcef151d2d7ece3fc9587();
+        EnsureRow();
         QcuuO=Resources.Messages.dph();
         if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) Row[QcuuO]=System.DBNull.Value;
         else

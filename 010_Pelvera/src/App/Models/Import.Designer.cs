@@ -34,7 +34,7 @@ namespace App.Models {
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
+                this.EnsureRow();
                 QcuuO = Resources.Messages.dev();
                 if ((global::System.String.Empty.Equals(value) == true)) {
                     this.Row[QcuuO] = global::System.DBNull.Value;
@@ -61,7 +61,7 @@ namespace App.Models {
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
+                this.EnsureRow();
                 QcuuO = Resources.Messages.deu();
                 if ((global::System.String.Empty.Equals(value) == true)) {
                     this.Row[QcuuO] = global::System.DBNull.Value;
@@ -119,7 +119,7 @@ namespace App.Models {
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
+                this.EnsureRow();
                 QcuuO = Resources.Messages.des();
                 if ((value == false)) {
                     this.Row[QcuuO] = value;
@@ -146,7 +146,7 @@ namespace App.Models {
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
+                this.EnsureRow();
                 QcuuO = Resources.Messages.der();
                 if ((value == 1)) {
                     this.Row[QcuuO] = value;
@@ -173,7 +173,7 @@ namespace App.Models {
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
+                this.EnsureRow();
                 QcuuO = Resources.Messages.czv();
                 if ((value == false)) {
                     this.Row[QcuuO] = value;
@@ -200,7 +200,7 @@ namespace App.Models {
                 }
             }
             set {
-                this.__n444fcef151d2d7ece3fc9587();
+                this.EnsureRow();
                 QcuuO = Resources.Messages.czu();
                 if ((value == false)) {
                     this.Row[QcuuO] = value;

@@ -95,9 +95,9 @@ namespace App.Models {
                     return Row[QcuuO].ToString();
             }
             set {
-                // Setters call __n444fcef151d2d7ece3fc9587() before touching
+                // Setters call EnsureRow() before touching
                 // Row. Keep that call ahead of the indexer.
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cxz();
 
                 // "" is stored as DBNull, so the empty string never appears in the cell. Reading
@@ -123,7 +123,7 @@ namespace App.Models {
                     return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cxy();
 
                 if(value == "")
@@ -147,7 +147,7 @@ namespace App.Models {
                     return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cxx();
 
                 // The default is never stored. Setting ImportAll clears the cell to DBNull, and
@@ -175,7 +175,7 @@ namespace App.Models {
                     return (string)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cxw();
                 // Unlike ColumnName, the value is stored as given, so "" is kept as "" and not
                 // turned into DBNull. The getter returns "" for both cases. The same holds for
@@ -197,7 +197,7 @@ namespace App.Models {
                     return (string)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cxv();
                 Row[QcuuO] = value;
             }
@@ -216,7 +216,7 @@ namespace App.Models {
                     return (string)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.ddp();
                 Row[QcuuO] = value;
             }
@@ -235,7 +235,7 @@ namespace App.Models {
                     return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dph();
 
                 // AlwaysAddNewValues is the default here and is stored as DBNull.
@@ -259,7 +259,7 @@ namespace App.Models {
                     return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.ddo();
 
                 // UseDefault is kept as DBNull and read back as UseDefault.
@@ -283,7 +283,7 @@ namespace App.Models {
                     return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cya();
 
                 // Identity is the default user id query and is never written to the cell.
@@ -307,7 +307,7 @@ namespace App.Models {
                     return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.ddm();
 
                 if (value == Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)
@@ -342,7 +342,7 @@ namespace App.Models {
                 }
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.ddl();
                 // Both true and false are stored as given. There is no way to clear the cell back
                 // to DBNull through this setter.
@@ -364,7 +364,7 @@ namespace App.Models {
                     return (bool)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cxt();
                 // Stored as given, like ShouldImport. Once set, the cell keeps a real boolean.
                 Row[QcuuO] = value;
@@ -452,7 +452,7 @@ namespace App.Models {
                     return (CheckinCommentsOptions)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dct();
 
                 // None is the default and is stored as DBNull.
@@ -476,7 +476,7 @@ namespace App.Models {
                     return (ExistingFileSettingsOptions)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcs();
 
                 // DontOverwrite is the default. An unset cell reads as DontOverwrite.
@@ -500,7 +500,7 @@ namespace App.Models {
                     return (CheckedOutUserOptions)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcr();
 
                 // LeaveAsIs is never stored. It reads back from DBNull.
@@ -524,7 +524,7 @@ namespace App.Models {
                     return (DocumentStatusOptions)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcq();
 
                 if (value == DocumentStatusOptions.CheckIn)
@@ -547,7 +547,7 @@ namespace App.Models {
                     return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcb();
 
                 // "" clears the cell, and an unset cell reads as "".
@@ -577,7 +577,7 @@ namespace App.Models {
                 }
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcp();
 
                 // Zero and negative values clear the cell, and the getter then gives 0. For
@@ -602,7 +602,7 @@ namespace App.Models {
                     return (bool)Row[QcuuO];
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dco();
 
                 // Only true is ever stored. false clears the cell, which reads back as false.
@@ -639,7 +639,7 @@ namespace App.Models {
             // Stores true and false as given. Unlike IsMajorVersion, false is kept as a real
             // value.
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcn();
                 Row[QcuuO] = value;
             }
@@ -658,7 +658,7 @@ namespace App.Models {
                     return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.cqv();
 
                 // "" is stored as DBNull and reads back as "".
@@ -686,7 +686,7 @@ namespace App.Models {
             // Stored as given. Setting "" keeps "" and does not fall back to Messages.ckh(). Only
             // DBNull brings that default back.
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcm();
                 Row[QcuuO] = value;
             }
@@ -716,7 +716,7 @@ namespace App.Models {
                 return maxFileSize;
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcl();
 
                 // Zero and negative values clear the cell, which then reads back as 1, not 0. For
@@ -741,7 +741,7 @@ namespace App.Models {
                     return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dck();
 
                 // "" is kept as DBNull. TargetPath reads back "" either way.
@@ -765,7 +765,7 @@ namespace App.Models {
                     return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = Messages.dcj();
 
                 // "" clears the cell, and an unset SourcePath reads as "".

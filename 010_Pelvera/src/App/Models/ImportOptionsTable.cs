@@ -27,7 +27,7 @@ namespace App.Models
 		/// <summary>
 		/// Reads true when there is no row or the value is DBNull, so an unset option means
 		/// allowed. It is false only when false was stored. The setter calls
-		/// __n444fcef151d2d7ece3fc9587 first and writes the value in both branches.
+		/// EnsureRow first and writes the value in both branches.
 		/// </summary>
 		public bool AllowOverwrite
 		{
@@ -42,7 +42,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cxc();
 				if (!value)
 				{
@@ -65,7 +65,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cxb();
 				if (!value)
 				{
@@ -88,7 +88,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cxa();
 				if (!value)
 				{

@@ -58,7 +58,7 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
                 QcuuO = Messages.cwl();
 
@@ -105,7 +105,7 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
                 QcuuO = Messages.cwk();
 
@@ -150,7 +150,7 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
                 QcuuO = Messages.cwj();
 
@@ -192,7 +192,7 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
                 QcuuO = Messages.cwi();
 
@@ -232,7 +232,7 @@ namespace App.Models
             }
             set
             {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
 
                 QcuuO = Messages.cwh();
 

@@ -65,7 +65,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.coh();
 				if (value == "")
 				{
@@ -92,7 +92,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cwy();
 				if (value == "")
 				{
@@ -119,7 +119,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cwx();
 				if (value == "")
 				{
@@ -169,7 +169,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cwt();
 				this.Row[this.QcuuO] = value;
 			}
@@ -187,7 +187,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cws();
 				this.Row[this.QcuuO] = value;
 			}
@@ -209,7 +209,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cwr();
 				if (value == "")
 				{
@@ -232,7 +232,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cwq();
 				this.Row[this.QcuuO] = value;
 			}
@@ -258,7 +258,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.cwp();
 				if (value == StsProvider.Tenant)
 				{
@@ -289,7 +289,7 @@ namespace App.Models
 			}
 			set
 			{
-				this.__n444fcef151d2d7ece3fc9587();
+				this.EnsureRow();
 				this.QcuuO = Messages.Ю();
 				if (value == SPAuthenticationMode.Office365Authentication)
 				{

@@ -56,7 +56,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.dei();
 				if (value == default(NTFSMappingOptions))
 				{
@@ -84,7 +84,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.deh();
 				if (value == LevelofAssignment.Item)
 				{
@@ -112,7 +112,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.deg();
 				if (value == default(AssignmentOption))
 				{
@@ -140,7 +140,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.def();
 				if (value == BreakInheritanceOptions.Break)
 				{
@@ -168,7 +168,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.dee();
 				if (value == default(BreakInheritanceandAssignOptions))
 				{
@@ -196,7 +196,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.ded();
 				if (value == default(ConsolidateandAssignOptions))
 				{
@@ -224,7 +224,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.cgt();
 				if (value == default(SharePermissionsOptions))
 				{
@@ -252,7 +252,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.dec();
 				if (value == default(PermissionsExistingOptions))
 				{
@@ -280,7 +280,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.deb();
 				if (value == SharePermissionAssignmentLevels.List)
 				{
@@ -308,7 +308,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.dea();
 				if (value == default(GrantPermissionsOption))
 				{
@@ -332,7 +332,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.ddz();
 				if (value)
 				{
@@ -356,7 +356,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.dek();
 				if (!value)
 				{
@@ -384,7 +384,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.ddx();
 				this.Row[this.QcuuO] = value;
 			}
@@ -407,7 +407,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.ddw();
 				this.Row[this.QcuuO] = value;
 			}
@@ -430,7 +430,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.ddv();
 				this.Row[this.QcuuO] = value;
 			}
@@ -453,7 +453,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.ddu();
 				this.Row[this.QcuuO] = value;
 			}
@@ -476,7 +476,7 @@ namespace App.Permissions
 			}
 			set
 			{
-				base.__n444fcef151d2d7ece3fc9587();
+				base.EnsureRow();
 				this.QcuuO = Resources.Messages.ddt();
 				this.Row[this.QcuuO] = value;
 			}

@@ -57,7 +57,7 @@ namespace Export.Data {
             }
             set {
                 // Every setter calls this before writing to the row.
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bbf();
                 if ((((int)(value)) == 0)) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -84,7 +84,7 @@ namespace Export.Data {
                 return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(Row[QcuuO]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bbe();
                 if ((((int)(value)) == 0)) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -111,7 +111,7 @@ namespace Export.Data {
                 return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(Row[QcuuO]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bbd();
                 if ((((int)(value)) == 0)) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -139,7 +139,7 @@ namespace Export.Data {
                 return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(Row[QcuuO]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bbc();
                 // The test is against the CheckIn member, not against zero as in the other enum
                 // setters.
@@ -168,7 +168,7 @@ namespace Export.Data {
                 return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bbb();
                 if ((((string)(value)) == "")) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -197,7 +197,7 @@ namespace Export.Data {
                 return i;
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bba();
                 if ((value <= 0)) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -223,7 +223,7 @@ namespace Export.Data {
                 return ((bool)(Row[QcuuO]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.baz();
                 if ((value == false)) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -255,7 +255,7 @@ namespace Export.Data {
                 }
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bay();
                 Row[QcuuO] = ((bool)(value));
             }
@@ -273,7 +273,7 @@ namespace Export.Data {
                 return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bax();
                 if ((((string)(value)) == "")) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -301,7 +301,7 @@ namespace Export.Data {
                 return ((string)(Row[QcuuO]));
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bav();
                 Row[QcuuO] = ((string)(value));
             }
@@ -330,7 +330,7 @@ namespace Export.Data {
                 return i;
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bau();
                 if ((value <= 0)) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -353,7 +353,7 @@ namespace Export.Data {
                 return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bat();
                 if ((((string)(value)) == "")) {
                     Row[QcuuO] = global::System.Convert.DBNull;
@@ -376,7 +376,7 @@ namespace Export.Data {
                 return Row[QcuuO].ToString();
             }
             set {
-                __n444fcef151d2d7ece3fc9587();
+                EnsureRow();
                 QcuuO = FieldNames.bas();
                 if ((((string)(value)) == "")) {
                     Row[QcuuO] = global::System.Convert.DBNull;

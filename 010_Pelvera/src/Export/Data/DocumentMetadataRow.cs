@@ -146,9 +146,9 @@ namespace Export.Data {
                 }
             }
             set {
-                // Every setter calls base.__n444fcef151d2d7ece3fc9587() before it touches the row.
+                // Every setter calls base.EnsureRow() before it touches the row.
                 // A new setter should keep that call first.
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bai();
                 // Writing the default stores DBNull, and the getter maps DBNull back to the same
                 // default. For example, setting (ContentTypeOptions)0 stores DBNull and reads back
@@ -181,7 +181,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bah();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -210,7 +210,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bag();
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentTypeOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -239,7 +239,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.baf();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -271,7 +271,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bae();
                 // A status of 5 is never stored. It becomes DBNull, and any other value, including
                 // 0, is stored as given.
@@ -301,7 +301,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bad();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -329,7 +329,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bac();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -358,7 +358,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.bab();
                 if ((value == ((global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)(5)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -386,7 +386,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.baa();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -414,7 +414,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azz();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -442,7 +442,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azy();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -471,7 +471,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azx();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -499,7 +499,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azw();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -527,7 +527,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azv();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -555,7 +555,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azu();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -583,7 +583,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azt();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -611,7 +611,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azs();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -639,7 +639,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azr();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -667,7 +667,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azq();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -695,7 +695,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azp();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -723,7 +723,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azo();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -751,7 +751,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azn();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -779,7 +779,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azm();
                 // Unlike most string setters, this one has no "" to DBNull mapping. "" is stored
                 // as "", yet the getter returns "" for both "" and DBNull.
@@ -804,7 +804,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azl();
                 // No "" to DBNull mapping here. A written "" stays in the column as "" instead of
                 // being cleared.
@@ -829,7 +829,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azk();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -857,7 +857,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azj();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -885,7 +885,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azi();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -913,7 +913,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azh();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -941,7 +941,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azg();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -969,7 +969,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azf();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -997,7 +997,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.cxy();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1025,7 +1025,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.aze();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1053,7 +1053,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azd();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1081,7 +1081,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azc();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1109,7 +1109,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.azb();
                 if ((value == ((global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1137,7 +1137,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.aza();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1166,7 +1166,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayz();
                 if ((value == global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1194,7 +1194,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayy();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1223,7 +1223,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayx();
                 if ((value == ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1252,7 +1252,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayw();
                 if ((value == ((global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)(0)))) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1281,7 +1281,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayv();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1309,7 +1309,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayu();
                 if ((value == "")) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1338,7 +1338,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayt();
                 if ((value == global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1366,7 +1366,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ays();
                 // No "" to DBNull mapping. A written "" is kept as "".
                 this.Row[this.columnName] = value;
@@ -1390,7 +1390,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayr();
                 // No "" to DBNull mapping. A written "" is kept as "".
                 this.Row[this.columnName] = value;
@@ -1414,7 +1414,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayq();
                 if ((value == false)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;
@@ -1442,7 +1442,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayp();
                 // False is stored as false rather than DBNull, so the column holds a value either
                 // way. The getter returns the same result in both cases.
@@ -1468,7 +1468,7 @@ namespace Export.Data {
                 }
             }
             set {
-                base.__n444fcef151d2d7ece3fc9587();
+                base.EnsureRow();
                 this.columnName = ImportMessages.ayo();
                 if ((value == global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault)) {
                     this.Row[this.columnName] = global::System.Convert.DBNull;

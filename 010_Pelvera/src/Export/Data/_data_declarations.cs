@@ -42,8 +42,8 @@ else
 
 }set{
 
-// Every setter calls __n444fcef151d2d7ece3fc9587() before it writes to the row.
-__n444fcef151d2d7ece3fc9587();
+// Every setter calls EnsureRow() before it writes to the row.
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bda();
@@ -66,7 +66,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bcz();
@@ -113,7 +113,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bcu();
@@ -140,7 +140,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bct();
@@ -166,7 +166,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bcs();
@@ -189,7 +189,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bcr();
@@ -212,7 +212,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bcq();
@@ -238,7 +238,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbj();
@@ -261,7 +261,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbb();
@@ -288,7 +288,7 @@ else {
 }
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bcp();
@@ -335,7 +335,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbr();
@@ -358,7 +358,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbq();
@@ -402,7 +402,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbl();
@@ -425,7 +425,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbk();
@@ -449,7 +449,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbj();
@@ -472,7 +472,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbi();
@@ -495,7 +495,7 @@ else
 
 }set{
 
-__n444fcef151d2d7ece3fc9587();
+EnsureRow();
 
 // Get column name
 QcuuO = ImportMessages.bbh();
