@@ -909,18 +909,18 @@ namespace MetadataImport
 		/// </summary>
 		internal MoveRuleTable()		
 		{			
-			__nfe022c77cf1889b12ae4fc92 = new	DataTable(ResourceStrings.azj());			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azi(), typeof(string), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azh(), typeof(MoveRuleTable.MoveOptions), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azg(), typeof(bool), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.azf(), typeof(bool), "", MappingType.Attribute));			
-			__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ResourceStrings.aze(), typeof(bool), "", MappingType.Attribute));			
+			SettingsTable = new	DataTable(ResourceStrings.azj());			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azi(), typeof(string), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azh(), typeof(MoveRuleTable.MoveOptions), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azg(), typeof(bool), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.azf(), typeof(bool), "", MappingType.Attribute));			
+			SettingsTable.Columns.Add(new DataColumn(ResourceStrings.aze(), typeof(bool), "", MappingType.Attribute));			
 		}		
 		public DataTable Schema			
 		{			
 			get			
 			{				
-				return __nfe022c77cf1889b12ae4fc92;			
+				return SettingsTable;			
 			}		
 		}		
 		

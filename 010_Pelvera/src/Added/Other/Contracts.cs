@@ -17,7 +17,7 @@ namespace Contracts
         }
 
         /// <summary>The table (BufferingSettings, DocumentMetadataRow, _data_declarations).</summary>
-        protected DataTable __nfe022c77cf1889b12ae4fc92
+        protected DataTable SettingsTable
         {
             get { return m_DataTable; }
             set { m_DataTable = value; }

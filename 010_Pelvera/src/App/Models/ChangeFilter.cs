@@ -9,20 +9,20 @@ namespace App.Models
 	{
 		internal ChangeFilter()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Resources.Messages.deq());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dep(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deo(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.den(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dem(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.del(), typeof(Pelvera.XPlica.Exporting.Model.ChangedTypes), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.bxq(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Resources.Messages.deq());
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dep(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deo(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.den(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dem(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.del(), typeof(Pelvera.XPlica.Exporting.Model.ChangedTypes), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.bxq(), typeof(string), "", MappingType.Attribute));
 		}
 
 		public DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 

@@ -4,9 +4,9 @@ namespace App.Models {
     ///</summary>
     public class SettingEntry : ExportContracts.SettingsRecord {
         internal SettingEntry() {
-            this.__nfe022c77cf1889b12ae4fc92 = new System.Data.DataTable(Resources.Messages.dew());
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.dev(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.deu(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable = new System.Data.DataTable(Resources.Messages.dew());
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.dev(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.deu(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
         }
         
         /// <summary>
@@ -14,7 +14,7 @@ namespace App.Models {
         ///</summary>
         public System.Data.DataTable Table {
             get {
-                return this.__nfe022c77cf1889b12ae4fc92;
+                return this.SettingsTable;
             }
         }
         
@@ -80,11 +80,11 @@ namespace App.Models {
         private ExtraData extras;
 
         internal ConfigOptions() {
-            this.__nfe022c77cf1889b12ae4fc92 = new System.Data.DataTable(Resources.Messages.det());
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.czv(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.czu(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.des(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.der(), typeof(int), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable = new System.Data.DataTable(Resources.Messages.det());
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czv(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czu(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.des(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.der(), typeof(int), global::System.String.Empty, System.Data.MappingType.Attribute));
             this.extras = new ExtraData();
         }
         
@@ -93,7 +93,7 @@ namespace App.Models {
         ///</summary>
         internal System.Data.DataTable Table {
             get {
-                return this.__nfe022c77cf1889b12ae4fc92;
+                return this.SettingsTable;
             }
         }
 

@@ -24,7 +24,7 @@ namespace App.Models {
         /// </summary>
         internal MetadataImportSettings() {
             // The table name comes from Messages.ddq() and is fixed for every instance.
-            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.ddq());
+            SettingsTable = new DataTable(Messages.ddq());
 
             //define the table structure
             DataColumn column = new DataColumn(Messages.ddr(), System.Type.GetType("System.Int32"), "", MappingType.Hidden);
@@ -33,31 +33,31 @@ namespace App.Models {
             column.AutoIncrement = true;
             // This column is added first and later becomes the primary key. DataTable then rejects
             // a second row with the same number.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(column);
+            SettingsTable.Columns.Add(column);
 
             // ColumnName and ColumnTitle are the only Element-mapped columns. In the XML form of
             // the table they are child elements, while the others are attributes. Changing a
             // MappingType changes that XML shape.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxz(), System.Type.GetType("System.String"), "", MappingType.Element));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxy(), System.Type.GetType("System.String"), "", MappingType.Element));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxz(), System.Type.GetType("System.String"), "", MappingType.Element));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxy(), System.Type.GetType("System.String"), "", MappingType.Element));
 
             // The enum-typed columns hold boxed enum values. The getters unbox them with a direct
             // cast to the same enum type.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxx(), typeof(Pelvera.Dockit.Importing.Model.MetadataOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxx(), typeof(Pelvera.Dockit.Importing.Model.MetadataOptions), "", MappingType.Attribute));
 
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxw(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddp(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dph(), typeof(Pelvera.Dockit.Importing.Model.FillInFieldAppendType), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxw(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddp(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dph(), typeof(Pelvera.Dockit.Importing.Model.FillInFieldAppendType), "", MappingType.Attribute));
 
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cya(), typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddm(), typeof(Pelvera.Dockit.Importing.Model.FailSafeActionType), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddo(), typeof(Pelvera.Dockit.Importing.Model.ColumnMappingOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxt(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddl(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cya(), typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddm(), typeof(Pelvera.Dockit.Importing.Model.FailSafeActionType), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddo(), typeof(Pelvera.Dockit.Importing.Model.ColumnMappingOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cxt(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.ddl(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
 
             //set the default key column
-            __nfe022c77cf1889b12ae4fc92.PrimaryKey = new System.Data.DataColumn[] { column };
+            SettingsTable.PrimaryKey = new System.Data.DataColumn[] { column };
             
             // create related objects
             eh = new FileNameTable();
@@ -72,7 +72,7 @@ namespace App.Models {
         /// </summary>
         internal DataTable Table {
             get {
-                return __nfe022c77cf1889b12ae4fc92;
+                return SettingsTable;
             }
         }
 
@@ -409,25 +409,25 @@ namespace App.Models {
         /// </summary>
         internal ImportOptions() {
             // The table name comes from Messages.dcu().
-            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.dcu());
+            SettingsTable = new DataTable(Messages.dcu());
 
             //define the table structure
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcs(), typeof(ExistingFileSettingsOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcr(), typeof(CheckedOutUserOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcq(), typeof(DocumentStatusOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcb(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcs(), typeof(ExistingFileSettingsOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcr(), typeof(CheckedOutUserOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcq(), typeof(DocumentStatusOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcb(), System.Type.GetType("System.String"), "", MappingType.Attribute));
             // MajorVersion is an Int32 column and MaxFileSize an Int64 column. Their getters cast
             // to int and long, which must match these types exactly or the unboxing throws.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcp(), System.Type.GetType("System.Int32"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dco(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcn(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cqv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcm(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcp(), System.Type.GetType("System.Int32"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dco(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcn(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cqv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcm(), System.Type.GetType("System.String"), "", MappingType.Attribute));
             // Int64 column. MaxFileSize unboxes it with (long).
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcl(), System.Type.GetType("System.Int64"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dct(), typeof(CheckinCommentsOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dck(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcj(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcl(), System.Type.GetType("System.Int64"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dct(), typeof(CheckinCommentsOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dck(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.dcj(), System.Type.GetType("System.String"), "", MappingType.Attribute));
         }
 
         /// <summary>
@@ -435,7 +435,7 @@ namespace App.Models {
         /// </summary>
         internal DataTable Table {
             get {
-                return __nfe022c77cf1889b12ae4fc92;
+                return SettingsTable;
             }
         }
 

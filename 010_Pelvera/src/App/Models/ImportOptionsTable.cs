@@ -12,16 +12,16 @@ namespace App.Models
 	{
 		internal ImportOptionsTable()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cxd());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxc(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxb(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxa(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Messages.cxd());
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cxc(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cxb(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cxa(), typeof(bool), "", MappingType.Attribute));
 		}
 		internal DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 		/// <summary>

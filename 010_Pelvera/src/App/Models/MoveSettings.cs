@@ -14,19 +14,19 @@ namespace App.Models
         /// </summary>
         internal MoveSettings()
         {
-            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cwm());
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwl(), typeof(System.String), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwk(), typeof(MoveSettings.MoveOptions), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwj(), typeof(System.Boolean), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwi(), typeof(System.Boolean), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwh(), typeof(System.Boolean), "", MappingType.Attribute));
+            SettingsTable = new DataTable(Messages.cwm());
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwl(), typeof(System.String), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwk(), typeof(MoveSettings.MoveOptions), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwj(), typeof(System.Boolean), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwi(), typeof(System.Boolean), "", MappingType.Attribute));
+            SettingsTable.Columns.Add(new DataColumn(Messages.cwh(), typeof(System.Boolean), "", MappingType.Attribute));
 
         }
         /// <summary>
         /// Hands out the table this object holds, so changes made through it affect what the
         /// properties read.
         /// </summary>
-        public DataTable Table { get { return __nfe022c77cf1889b12ae4fc92; } }
+        public DataTable Table { get { return SettingsTable; } }
         public System.String Name
         {
             get

@@ -17,23 +17,23 @@ namespace App.Models
 
 		internal SourceTable()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cwz());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.coh(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwy(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwt(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwr(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwq(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cws(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwp(), typeof(StsProvider), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.Ю(), typeof(SPAuthenticationMode), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwx(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Messages.cwz());
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.coh(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwy(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwt(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwr(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwq(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cws(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwp(), typeof(StsProvider), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.Ю(), typeof(SPAuthenticationMode), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Messages.cwx(), typeof(string), "", MappingType.Attribute));
 			this.columns = new FileNameListTable();
 		}
 		internal DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 		public FileNameListTable Columns

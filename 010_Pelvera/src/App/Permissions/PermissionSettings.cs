@@ -11,31 +11,31 @@ namespace App.Permissions
 	{
 		internal PermissionSettings()
 		{
-			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Resources.Messages.dej());
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dei(), typeof(NTFSMappingOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deh(), typeof(LevelofAssignment), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deg(), typeof(AssignmentOption), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.def(), typeof(BreakInheritanceOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dee(), typeof(BreakInheritanceandAssignOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ded(), typeof(ConsolidateandAssignOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.cgt(), typeof(SharePermissionsOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deb(), typeof(SharePermissionAssignmentLevels), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dea(), typeof(GrantPermissionsOption), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dec(), typeof(PermissionsExistingOptions), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddt(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddw(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddx(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddv(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddu(), typeof(string), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dek(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddz(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable = new DataTable(Resources.Messages.dej());
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dei(), typeof(NTFSMappingOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deh(), typeof(LevelofAssignment), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deg(), typeof(AssignmentOption), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.def(), typeof(BreakInheritanceOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dee(), typeof(BreakInheritanceandAssignOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ded(), typeof(ConsolidateandAssignOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.cgt(), typeof(SharePermissionsOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.deb(), typeof(SharePermissionAssignmentLevels), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dea(), typeof(GrantPermissionsOption), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dec(), typeof(PermissionsExistingOptions), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddt(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddw(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddx(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddv(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddu(), typeof(string), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.dek(), typeof(bool), "", MappingType.Attribute));
+			this.SettingsTable.Columns.Add(new DataColumn(Resources.Messages.ddz(), typeof(bool), "", MappingType.Attribute));
 		}
 
 		internal DataTable Table
 		{
 			get
 			{
-				return this.__nfe022c77cf1889b12ae4fc92;
+				return this.SettingsTable;
 			}
 		}
 

@@ -12,20 +12,20 @@ namespace Export.Data {
         /// column as an XML attribute rather than a child element.
         /// </summary>
         internal BufferingSettings() {
-            this.__nfe022c77cf1889b12ae4fc92 = new global::System.Data.DataTable(FieldNames.bbg());
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbe(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbd(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbc(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbb(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bba(), typeof(int), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.baz(), typeof(bool), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bay(), typeof(bool), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bax(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bav(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bau(), typeof(long), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbf(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bat(), typeof(string), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bas(), typeof(string), "", System.Data.MappingType.Attribute));
+            this.SettingsTable = new global::System.Data.DataTable(FieldNames.bbg());
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbe(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbd(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbc(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbb(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bba(), typeof(int), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.baz(), typeof(bool), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bay(), typeof(bool), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bax(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bav(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bau(), typeof(long), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bbf(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bat(), typeof(string), "", System.Data.MappingType.Attribute));
+            SettingsTable.Columns.Add(new System.Data.DataColumn(FieldNames.bas(), typeof(string), "", System.Data.MappingType.Attribute));
         }
 
         /// <summary>
@@ -34,7 +34,7 @@ namespace Export.Data {
         /// </summary>
         internal global::System.Data.DataTable Table {
             get {
-                return __nfe022c77cf1889b12ae4fc92;
+                return SettingsTable;
             }
         }
         

@@ -37,72 +37,72 @@ namespace Export.Data {
         internal DocumentMetadataRow() {
             // The constructor argument is the table name. DataTable also uses it as the row
             // element name when the table is written as XML.
-            this.__nfe022c77cf1889b12ae4fc92 = new global::System.Data.DataTable(ImportMessages.baj());
+            this.SettingsTable = new global::System.Data.DataTable(ImportMessages.baj());
             // The key column is kept in a local because PrimaryKey is set from it at the end.
             // Hidden mapping leaves it out of XML read or written through the table.
             global::System.Data.DataColumn keyColumn = new global::System.Data.DataColumn(ImportMessages.л(), typeof(int), null, global::System.Data.MappingType.Hidden);
             // With the default seed 0 and step 1, rows are numbered 0, 1, 2, … as they are added,
             // so callers never have to supply a key.
             keyColumn.AutoIncrement = true;
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(keyColumn);
+            this.SettingsTable.Columns.Add(keyColumn);
             // Attribute mapping writes the column as an XML attribute on the row element. A column
             // holding DBNull produces no attribute, so a default stored as DBNull leaves nothing
             // in the XML.
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bai(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bah(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bag(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baf(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bae(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bad(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bac(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bab(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baa(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azz(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azv(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azu(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azt(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azx(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azw(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azo(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azn(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azs(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azr(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azq(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azm(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azl(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azh(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azg(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azf(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azk(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azj(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azi(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azc(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azb(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aza(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.cxy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aze(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azd(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bai(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bah(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bag(), typeof(global::Pelvera.DocKIT.Controls.ContentTypeOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baf(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bae(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bad(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bac(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.bab(), typeof(global::Pelvera.DocKIT.Controls.ContentApprovalStatusOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.baa(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azz(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azv(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azu(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azt(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azx(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azw(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azo(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azn(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azs(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azr(), typeof(global::Pelvera.DocKIT.Controls.SystemDateUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azq(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azm(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azl(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azh(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azg(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azf(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azk(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azj(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azi(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azc(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azb(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aza(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.cxy(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.aze(), typeof(global::Pelvera.DocKIT.Controls.SystemUserUpdateOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.azd(), typeof(string), null, global::System.Data.MappingType.Attribute));
             // Two columns share the UserIDQueryType enum. UserIdQueryType and
             // SecondaryUserIdQueryType read and write them independently.
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayx(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayw(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayz(), typeof(global::Pelvera.Dockit.Importing.Model.FailSafeActionType), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayy(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayx(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayw(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayz(), typeof(global::Pelvera.Dockit.Importing.Model.FailSafeActionType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayy(), typeof(string), null, global::System.Data.MappingType.Attribute));
             // ElementName and ElementTitle are the only columns mapped as child elements rather
             // than attributes. Changing either mapping changes the XML the table reads and writes.
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayv(), typeof(string), null, global::System.Data.MappingType.Element));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayu(), typeof(string), null, global::System.Data.MappingType.Element));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayt(), typeof(global::Pelvera.Dockit.Importing.Model.MetadataOptions), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ays(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayr(), typeof(string), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayq(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayo(), typeof(global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayv(), typeof(string), null, global::System.Data.MappingType.Element));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayu(), typeof(string), null, global::System.Data.MappingType.Element));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayt(), typeof(global::Pelvera.Dockit.Importing.Model.MetadataOptions), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ays(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayr(), typeof(string), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayq(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
+            this.SettingsTable.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayo(), typeof(global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType), null, global::System.Data.MappingType.Attribute));
             // Set after all columns exist. PrimaryKey makes the key column unique and non-null,
             // and auto-increment satisfies both for every added row.
-            this.__nfe022c77cf1889b12ae4fc92.PrimaryKey = new global::System.Data.DataColumn[] {
+            this.SettingsTable.PrimaryKey = new global::System.Data.DataColumn[] {
                     keyColumn};
             // Both helpers exist from construction on, so ValueSource and DefaultSource never
             // return null.
@@ -116,7 +116,7 @@ namespace Export.Data {
         /// </summary>
         internal global::System.Data.DataTable SchemaTable {
             get {
-                return this.__nfe022c77cf1889b12ae4fc92;
+                return this.SettingsTable;
             }
         }
 

@@ -13,17 +13,17 @@ namespace Export.Data {
 /// </summary>
 public class TextValueTable : Contracts.EditableRowBase {
 internal TextValueTable() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bdb());
+SettingsTable = new DataTable(ImportMessages.bdb());
 // MappingType.Attribute makes the column an XML attribute when the table is read or written as
 // XML. The empty expression means the column is not computed.
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bda() , typeof (string), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcz() , typeof (string), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bda() , typeof (string), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcz() , typeof (string), "", MappingType.Attribute));
 }
 #region Data Relations
 /// <summary>
 /// Returns the table built in the constructor, the same instance on every call.
 /// </summary>
-public System.Data.DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+public System.Data.DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 public string PrimaryText {get {
@@ -82,18 +82,18 @@ else
 /// </summary>
 public class FlagTable : Contracts.EditableRowBase {
 internal FlagTable() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bcv());
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcu() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bct() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcs() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcr() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcq() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbb() , typeof (string), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bcp() , typeof (string), "", MappingType.Attribute));
+SettingsTable = new DataTable(ImportMessages.bcv());
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcu() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bct() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcs() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcr() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcq() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbb() , typeof (string), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bcp() , typeof (string), "", MappingType.Attribute));
 }
 #region Data Relations
-internal DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+internal DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 /// <summary>
@@ -307,13 +307,13 @@ else
 /// </summary>
 public class CustomPropertySource : Contracts.EditableRowBase {
 internal CustomPropertySource() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bbs());
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbr() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbq() , typeof (bool), "", MappingType.Attribute));
+SettingsTable = new DataTable(ImportMessages.bbs());
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbr() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbq() , typeof (bool), "", MappingType.Attribute));
 base.KAtjC = new CustomPropertyAccessor();
 }
 #region Data Relations
-internal DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+internal DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 /// <summary>
@@ -371,17 +371,17 @@ else
 }
 public partial class MoveRuleTable : Contracts.EditableRowBase {
 internal MoveRuleTable() {
-__nfe022c77cf1889b12ae4fc92 = new DataTable(ImportMessages.bbm());
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbl() , typeof (string), "", MappingType.Attribute));
+SettingsTable = new DataTable(ImportMessages.bbm());
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbl() , typeof (string), "", MappingType.Attribute));
 // The column is typed with the enum, and the MoveMode getter relies on this when it casts the cell
 // back to MoveOptions.
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbk() , typeof (MoveRuleTable.MoveOptions), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbi() , typeof (bool), "", MappingType.Attribute));
-__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(ImportMessages.bbh() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbk() , typeof (MoveRuleTable.MoveOptions), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbj() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbi() , typeof (bool), "", MappingType.Attribute));
+SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbh() , typeof (bool), "", MappingType.Attribute));
 }
 #region Data Relations
-public System.Data.DataTable SchemaTable {get {return __nfe022c77cf1889b12ae4fc92;}}
+public System.Data.DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 /// <summary>
