@@ -904,7 +904,7 @@ namespace MetadataImport
 	public partial class MoveRuleTable : Evaluation.RecordBase
 	{
 		/// <summary>
-		/// Each property below reads its column through QcuuO, which is set right before each
+		/// Each property below reads its column through CurrentColumn, which is set right before each
 		/// lookup, so the assignment and the lookup must stay together.
 		/// </summary>
 		internal MoveRuleTable()		
@@ -932,21 +932,21 @@ namespace MetadataImport
 				// column: the FileInspector value, DoNotMove, or true.
 				if(!HasRow())					
 					return "";				
-				QcuuO = ResourceStrings.azi();				
-				if(System.DBNull.Value.Equals(Row[QcuuO]))					
+				CurrentColumn = ResourceStrings.azi();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return Evaluation.FileInspector.__nd5cd44803e992bab0b06305a();
-				return Row[QcuuO].ToString();			
+				return Row[CurrentColumn].ToString();			
 			}			
 			set			
 			{				
 				EnsureRow();				
-				QcuuO = ResourceStrings.azi();				
+				CurrentColumn = ResourceStrings.azi();				
 				// An empty name is stored as DBNull, which reads back as the FileInspector value
 				// rather than as an empty string.
 				if(value == "")					
-					Row[QcuuO] = System.DBNull.Value;				
+					Row[CurrentColumn] = System.DBNull.Value;				
 				else					
-					Row[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public MoveRuleTable.MoveOptions MoveOption		
@@ -955,21 +955,21 @@ namespace MetadataImport
 			{				
 				if(!HasRow())					
 					return MoveRuleTable.MoveOptions.DoNotMove;				
-				QcuuO = ResourceStrings.azh();				
-				if(System.DBNull.Value.Equals(Row[QcuuO]))					
+				CurrentColumn = ResourceStrings.azh();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return MoveRuleTable.MoveOptions.DoNotMove;				
-				return (MoveRuleTable.MoveOptions) Row[QcuuO];			
+				return (MoveRuleTable.MoveOptions) Row[CurrentColumn];			
 			}			
 			set			
 			{				
 				EnsureRow();				
-				QcuuO = ResourceStrings.azh();				
+				CurrentColumn = ResourceStrings.azh();				
 				// DoNotMove is stored as DBNull, which the getter maps back to DoNotMove, so the
 				// value round-trips.
 				if(value == MoveOptions.DoNotMove)					
-					Row[QcuuO] = System.DBNull.Value;				
+					Row[CurrentColumn] = System.DBNull.Value;				
 				else					
-					Row[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public bool IncludeSubfolders		
@@ -978,21 +978,21 @@ namespace MetadataImport
 			{				
 				if(!HasRow())					
 					return true;								
-				QcuuO = ResourceStrings.azg();				
+				CurrentColumn = ResourceStrings.azg();				
 				// A DBNull column and a missing row both read as true.
-				if(System.DBNull.Value.Equals(Row[QcuuO]))					
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return true;				
-				return (bool) Row[QcuuO];			
+				return (bool) Row[CurrentColumn];			
 			}			
 			set			
 			{				
 				EnsureRow();				
-				QcuuO = ResourceStrings.azg();				
+				CurrentColumn = ResourceStrings.azg();				
 				// False is stored as a value and not as DBNull, because DBNull reads back as true.
 				if(value == false)					
-					Row[QcuuO] = value;				
+					Row[CurrentColumn] = value;				
 				else					
-					Row[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public bool SkipEmpty		
@@ -1001,19 +1001,19 @@ namespace MetadataImport
 			{				
 				if(!HasRow())					
 					return true;								
-				QcuuO = ResourceStrings.azf();				
-				if(System.DBNull.Value.Equals(Row[QcuuO]))					
+				CurrentColumn = ResourceStrings.azf();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return true;				
-				return (bool) Row[QcuuO];			
+				return (bool) Row[CurrentColumn];			
 			}			
 			set			
 			{				
 				EnsureRow();				
-				QcuuO = ResourceStrings.azf();				
+				CurrentColumn = ResourceStrings.azf();				
 				if(value == false)					
-					Row[QcuuO] = value;				
+					Row[CurrentColumn] = value;				
 				else					
-					Row[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}		
 		public bool EnableRule		
@@ -1022,19 +1022,19 @@ namespace MetadataImport
 			{				
 				if(!HasRow())					
 					return true;								
-				QcuuO = ResourceStrings.aze();				
-				if(System.DBNull.Value.Equals(Row[QcuuO]))					
+				CurrentColumn = ResourceStrings.aze();				
+				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
 					return true;				
-				return (bool) Row[QcuuO];			
+				return (bool) Row[CurrentColumn];			
 			}			
 			set			
 			{				
 				EnsureRow();				
-				QcuuO = ResourceStrings.aze();				
+				CurrentColumn = ResourceStrings.aze();				
 				if(value == false)					
-					Row[QcuuO] = value;				
+					Row[CurrentColumn] = value;				
 				else					
-					Row[QcuuO] = value;			
+					Row[CurrentColumn] = value;			
 			}		
 		}
 	}

@@ -36,7 +36,7 @@ namespace Contracts
             set { m_FieldName = value; }
         }
 
-        protected string QcuuO
+        protected string CurrentColumn
         {
             get { return m_FieldName; }
             set { m_FieldName = value; }

@@ -34,19 +34,19 @@ namespace App.Models
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.dep();
-				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.dep();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.dep();
+				this.CurrentColumn = Resources.Messages.dep();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -58,19 +58,19 @@ namespace App.Models
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.deo();
-				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.deo();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.deo();
+				this.CurrentColumn = Resources.Messages.deo();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -82,19 +82,19 @@ namespace App.Models
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.den();
-				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.den();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.den();
+				this.CurrentColumn = Resources.Messages.den();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -106,19 +106,19 @@ namespace App.Models
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.dem();
-				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.dem();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.dem();
+				this.CurrentColumn = Resources.Messages.dem();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -130,23 +130,23 @@ namespace App.Models
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.bxq();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.bxq();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return this.Row[this.QcuuO].ToString();
+					return this.Row[this.CurrentColumn].ToString();
 				}
 				return "";
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.bxq();
+				this.CurrentColumn = Resources.Messages.bxq();
 				if (value == "")
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -158,18 +158,18 @@ namespace App.Models
 				{
 					return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 				}
-				this.QcuuO = Resources.Messages.del();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.del();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (Pelvera.XPlica.Exporting.Model.ChangedTypes)this.Row[this.QcuuO];
+					return (Pelvera.XPlica.Exporting.Model.ChangedTypes)this.Row[this.CurrentColumn];
 				}
 				return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.del();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Resources.Messages.del();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

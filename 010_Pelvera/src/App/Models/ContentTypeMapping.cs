@@ -106,22 +106,22 @@ internal System.Data.DataTable SchemaTable {
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
     get {
-        // This check runs before QcuuO is set or the row is read, so a false result leaves QcuuO
+        // This check runs before CurrentColumn is set or the row is read, so a false result leaves CurrentColumn
         // unchanged.
         if (HasRow()==false) {
             return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
-            // QcuuO is a single field shared by all accessors. Each accessor overwrites it just
+            // CurrentColumn is a single field shared by all accessors. Each accessor overwrites it just
             // before use, so afterwards it names the column touched last.
-            QcuuO=Resources.Messages.czn();
+            CurrentColumn=Resources.Messages.czn();
             // The cell is compared with the DBNull singleton. A stored default is kept as DBNull,
             // so this branch also covers a value that was explicitly set to UseDefault.
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[CurrentColumn];
                 }
             }
         }
@@ -129,14 +129,14 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
         // EnsureRow() is called before the column name is set and before the row
         // is written. Every setter keeps this order.
         EnsureRow();
-        QcuuO=Resources.Messages.czn();
+        CurrentColumn=Resources.Messages.czn();
         // UseDefault is stored as DBNull rather than as the enum value. Example: setting ContentType
         // to UseDefault leaves the cell DBNull, and the getter then returns UseDefault. If the default
         // ever changes, the two getter returns and this comparison must change together. Otherwise
         // setting the old default stores DBNull and reads back as the new one.
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -148,23 +148,23 @@ public string ContentTypeName {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czm();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czm();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
                 // The column is typed string, so ToString returns the stored text unchanged.
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czm();
+        CurrentColumn=Resources.Messages.czm();
         // Only the exact empty string becomes DBNull. "" and an unset cell both read back as "".
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -176,21 +176,21 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
             return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
-            QcuuO=Resources.Messages.czl();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czl();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czl();
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czl();
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ParentContentTypeName {
@@ -199,21 +199,21 @@ public string ParentContentTypeName {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czk();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czk();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czk();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czk();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -226,21 +226,21 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
             return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.czj();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czj();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czj();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czj();
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ApprovalComment {
@@ -249,21 +249,21 @@ public string ApprovalComment {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czi();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czi();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czi();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czi();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ApprovalReviewer {
@@ -272,21 +272,21 @@ public string ApprovalReviewer {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czh();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czh();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czh();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czh();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalStatus {
@@ -295,21 +295,21 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalSta
             return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.czg();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czg();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czg();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czg();
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string SecondaryApprovalComment {
@@ -318,21 +318,21 @@ public string SecondaryApprovalComment {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czf();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czf();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czf();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czf();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ApprovalWorkflowName {
@@ -341,21 +341,21 @@ public string ApprovalWorkflowName {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cze();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cze();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cze();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cze();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -368,23 +368,23 @@ public bool IsContentTypeHidden {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.czd();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czd();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
                 // The cast unboxes the stored object. The column is typed bool, so anything stored
                 // through this table is a bool.
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czd();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czd();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -397,21 +397,21 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.czc();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czc();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czc();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czc();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -423,21 +423,21 @@ public string CreatedDateFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.czb();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.czb();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.czb();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.czb();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -449,21 +449,21 @@ public bool IsCreatedDateLocked {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cza();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cza();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cza();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cza();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -475,21 +475,21 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyz();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyz();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyz();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyz();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ModifiedDateFormula {
@@ -498,21 +498,21 @@ public string ModifiedDateFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyy();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyy();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyy();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyy();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsModifiedDateLocked {
@@ -521,21 +521,21 @@ public bool IsModifiedDateLocked {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyx();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyx();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyx();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyx();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -548,21 +548,21 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyw();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyw();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyw();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyw();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ModifiedByFormula {
@@ -571,21 +571,21 @@ public string ModifiedByFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyv();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyv();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyv();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyv();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsModifiedByLocked {
@@ -594,21 +594,21 @@ public bool IsModifiedByLocked {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyu();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyu();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyu();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyu();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -620,21 +620,21 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
             return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyt();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyt();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyt();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyt();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string CreatedByFormula {
@@ -643,21 +643,21 @@ public string CreatedByFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cys();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cys();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cys();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cys();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -670,21 +670,21 @@ public string DocumentNumberFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyr();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyr();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)Row[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyr();
+        CurrentColumn=Resources.Messages.cyr();
         // The value is stored as given, with no mapping to DBNull. An empty string is kept as ""
         // in the cell, so the row differs from an unset one even though both read back as "".
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -697,20 +697,20 @@ public string DocumentNumberPrefix {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyq();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyq();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)Row[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyq();
+        CurrentColumn=Resources.Messages.cyq();
         // Stored as given, so "" occupies the cell instead of leaving it DBNull.
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -722,21 +722,21 @@ public bool IsDocumentNumberLocked {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyp();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyp();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyp();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyp();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -749,21 +749,21 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyo();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyo();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyo();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyo();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -775,21 +775,21 @@ public string RetentionFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyn();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyn();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyn();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyn();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsRetentionLocked {
@@ -798,21 +798,21 @@ public bool IsRetentionLocked {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cym();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cym();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cym();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cym();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -824,21 +824,21 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyl();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyl();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyl();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyl();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string ExpirationFormula {
@@ -847,21 +847,21 @@ public string ExpirationFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyk();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyk();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyk();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyk();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsExpirationLocked {
@@ -870,21 +870,21 @@ public bool IsExpirationLocked {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyj();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyj();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyj();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyj();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -896,21 +896,21 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyi();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyi();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyi();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyi();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string StatusFormula {
@@ -919,21 +919,21 @@ public string StatusFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyh();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyh();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyh();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyh();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public bool IsStatusLocked {
@@ -942,21 +942,21 @@ public bool IsStatusLocked {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cyg();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyg();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyg();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyg();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -969,21 +969,21 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
             return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
-            QcuuO=Resources.Messages.cyf();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyf();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
-                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[QcuuO];
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyf();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyf();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 public string OwnerFormula {
@@ -992,21 +992,21 @@ public string OwnerFormula {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cye();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cye();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cye();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cye();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1018,21 +1018,21 @@ public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
             return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
         }
         else {
-            QcuuO=Resources.Messages.cyd();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyd();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyd();
-        if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyd();
+        if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1044,21 +1044,21 @@ public string FailSafeValue {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cyc();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyc();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyc();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyc();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1071,21 +1071,21 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
             return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
         }
         else {
-            QcuuO=Resources.Messages.cyb();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cyb();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
             }
             else {
-                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[QcuuO];
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cyb();
-        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cyb();
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1098,21 +1098,21 @@ public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUse
             return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
         }
         else {
-            QcuuO=Resources.Messages.cya();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cya();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
             }
             else {
-                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[QcuuO];
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cya();
-        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cya();
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1124,21 +1124,21 @@ public string MetadataXmlElement {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxz();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxz();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cxz();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cxz();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1150,21 +1150,21 @@ public string MetadataXmlRoot {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxy();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxy();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cxy();
-        if (value=="") Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cxy();
+        if (value=="") Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1176,21 +1176,21 @@ public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
             return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
         }
         else {
-            QcuuO=Resources.Messages.cxx();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxx();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cxx();
-        if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cxx();
+        if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1203,19 +1203,19 @@ public string MetadataSourceName {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxw();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxw();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)Row[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cxw();
-        Row[QcuuO]=value;
+        CurrentColumn=Resources.Messages.cxw();
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1227,19 +1227,19 @@ public string MetadataTargetName {
             return "";
         }
         else {
-            QcuuO=Resources.Messages.cxv();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxv();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return "";
             }
             else {
-                return (string)Row[QcuuO];
+                return (string)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cxv();
-        Row[QcuuO]=value;
+        CurrentColumn=Resources.Messages.cxv();
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1251,21 +1251,21 @@ public bool IsMetadataImportEnabled {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cxu();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxu();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cxu();
-        if (value==false) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.cxu();
+        if (value==false) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1278,20 +1278,20 @@ public bool IsMetadataOverwriteEnabled {
             return false;
         }
         else {
-            QcuuO=Resources.Messages.cxt();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.cxt();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return false;
             }
             else {
-                return (bool)Row[QcuuO];
+                return (bool)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.cxt();
+        CurrentColumn=Resources.Messages.cxt();
         // Written without the default-to-DBNull mapping the other bool setters use.
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>
@@ -1304,21 +1304,21 @@ public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInFieldAppendMod
             return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
         }
         else {
-            QcuuO=Resources.Messages.dph();
-            if (System.DBNull.Value.Equals(Row[QcuuO])) {
+            CurrentColumn=Resources.Messages.dph();
+            if (System.DBNull.Value.Equals(Row[CurrentColumn])) {
                 return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
             }
             else {
-                return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[CurrentColumn];
                 }
             }
         }
     set {
         EnsureRow();
-        QcuuO=Resources.Messages.dph();
-        if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) Row[QcuuO]=System.DBNull.Value;
+        CurrentColumn=Resources.Messages.dph();
+        if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) Row[CurrentColumn]=System.DBNull.Value;
         else
-        Row[QcuuO]=value;
+        Row[CurrentColumn]=value;
         }
     }
 /// <summary>

@@ -24,23 +24,23 @@ namespace App.Models {
                     return global::System.String.Empty;
                 }
                 else {
-                    QcuuO = Resources.Messages.dev();
-                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.dev();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return global::System.String.Empty;
                     }
                     else {
-                        return this.Row[QcuuO].ToString();
+                        return this.Row[CurrentColumn].ToString();
                     }
                 }
             }
             set {
                 this.EnsureRow();
-                QcuuO = Resources.Messages.dev();
+                CurrentColumn = Resources.Messages.dev();
                 if ((global::System.String.Empty.Equals(value) == true)) {
-                    this.Row[QcuuO] = global::System.DBNull.Value;
+                    this.Row[CurrentColumn] = global::System.DBNull.Value;
                 }
                 else {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
@@ -51,23 +51,23 @@ namespace App.Models {
                     return global::System.String.Empty;
                 }
                 else {
-                    QcuuO = Resources.Messages.deu();
-                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.deu();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return global::System.String.Empty;
                     }
                     else {
-                        return this.Row[QcuuO].ToString();
+                        return this.Row[CurrentColumn].ToString();
                     }
                 }
             }
             set {
                 this.EnsureRow();
-                QcuuO = Resources.Messages.deu();
+                CurrentColumn = Resources.Messages.deu();
                 if ((global::System.String.Empty.Equals(value) == true)) {
-                    this.Row[QcuuO] = global::System.DBNull.Value;
+                    this.Row[CurrentColumn] = global::System.DBNull.Value;
                 }
                 else {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
@@ -109,23 +109,23 @@ namespace App.Models {
                     return true;
                 }
                 else {
-                    QcuuO = Resources.Messages.des();
-                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.des();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return true;
                     }
                     else {
-                        return ((bool)(this.Row[QcuuO]));
+                        return ((bool)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
                 this.EnsureRow();
-                QcuuO = Resources.Messages.des();
+                CurrentColumn = Resources.Messages.des();
                 if ((value == false)) {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
@@ -136,23 +136,23 @@ namespace App.Models {
                     return 1;
                 }
                 else {
-                    QcuuO = Resources.Messages.der();
-                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.der();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return 1;
                     }
                     else {
-                        return ((int)(this.Row[QcuuO]));
+                        return ((int)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
                 this.EnsureRow();
-                QcuuO = Resources.Messages.der();
+                CurrentColumn = Resources.Messages.der();
                 if ((value == 1)) {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
@@ -163,23 +163,23 @@ namespace App.Models {
                     return false;
                 }
                 else {
-                    QcuuO = Resources.Messages.czv();
-                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.czv();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return false;
                     }
                     else {
-                        return ((bool)(this.Row[QcuuO]));
+                        return ((bool)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
                 this.EnsureRow();
-                QcuuO = Resources.Messages.czv();
+                CurrentColumn = Resources.Messages.czv();
                 if ((value == false)) {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }
@@ -190,23 +190,23 @@ namespace App.Models {
                     return true;
                 }
                 else {
-                    QcuuO = Resources.Messages.czu();
-                    if ((global::System.DBNull.Value.Equals(this.Row[QcuuO]) == true)) {
+                    CurrentColumn = Resources.Messages.czu();
+                    if ((global::System.DBNull.Value.Equals(this.Row[CurrentColumn]) == true)) {
                         return true;
                     }
                     else {
-                        return ((bool)(this.Row[QcuuO]));
+                        return ((bool)(this.Row[CurrentColumn]));
                     }
                 }
             }
             set {
                 this.EnsureRow();
-                QcuuO = Resources.Messages.czu();
+                CurrentColumn = Resources.Messages.czu();
                 if ((value == false)) {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
                 else {
-                    this.Row[QcuuO] = value;
+                    this.Row[CurrentColumn] = value;
                 }
             }
         }

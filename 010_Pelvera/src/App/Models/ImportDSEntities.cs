@@ -83,29 +83,29 @@ namespace App.Models {
             // getter returns the default without indexing Row.
             get {
                 if (!HasRow()) return "";
-                // QcuuO is an instance field reused by every accessor. It is always assigned right
+                // CurrentColumn is an instance field reused by every accessor. It is always assigned right
                 // before the indexer reads or writes with it.
-                QcuuO = Messages.cxz();
+                CurrentColumn = Messages.cxz();
 
                 // DBNull stands for "not set" and reads back as "". Both a stored "" and an unset
                 // cell give the same result.
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return Row[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
                 // Setters call EnsureRow() before touching
                 // Row. Keep that call ahead of the indexer.
                 EnsureRow();
-                QcuuO = Messages.cxz();
+                CurrentColumn = Messages.cxz();
 
                 // "" is stored as DBNull, so the empty string never appears in the cell. Reading
                 // it back still gives "".
                 if(value == "")
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -115,21 +115,21 @@ namespace App.Models {
             get
             {
                 if (!HasRow()) return "";
-                QcuuO = Messages.cxy();
+                CurrentColumn = Messages.cxy();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return Row[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.cxy();
+                CurrentColumn = Messages.cxy();
 
                 if(value == "")
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -139,24 +139,24 @@ namespace App.Models {
             get {
                 // When nothing is set, ImportAll is the value.
                 if (!HasRow()) return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
-                QcuuO = Messages.cxx();
+                CurrentColumn = Messages.cxx();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 else
-                    return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.MetadataOptions)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.cxx();
+                CurrentColumn = Messages.cxx();
 
                 // The default is never stored. Setting ImportAll clears the cell to DBNull, and
                 // the getter maps DBNull back to ImportAll, so the round trip holds. The other
                 // enum setters follow the same rule with their own default.
                 if (value == Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -165,22 +165,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return "";
-                QcuuO = Messages.cxw();
+                CurrentColumn = Messages.cxw();
 
                 // DBNull is checked before the (string) cast, so an unset cell never reaches the
                 // cast.
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return (string)Row[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.cxw();
+                CurrentColumn = Messages.cxw();
                 // Unlike ColumnName, the value is stored as given, so "" is kept as "" and not
                 // turned into DBNull. The getter returns "" for both cases. The same holds for
                 // AttributeValue and AttributeNamespace.
-                Row[QcuuO] = value;
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -189,17 +189,17 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return "";
-                QcuuO = Messages.cxv();
+                CurrentColumn = Messages.cxv();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return (string)Row[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.cxv();
-                Row[QcuuO] = value;
+                CurrentColumn = Messages.cxv();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -208,17 +208,17 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return "";
-                QcuuO = Messages.ddp();
+                CurrentColumn = Messages.ddp();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return (string)Row[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.ddp();
-                Row[QcuuO] = value;
+                CurrentColumn = Messages.ddp();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -227,22 +227,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
-                QcuuO = Messages.dph();
+                CurrentColumn = Messages.dph();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
                 else
-                    return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dph();
+                CurrentColumn = Messages.dph();
 
                 // AlwaysAddNewValues is the default here and is stored as DBNull.
                 if (value == Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -251,22 +251,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
-                QcuuO = Messages.ddo();
+                CurrentColumn = Messages.ddo();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
                 else
-                    return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)Row[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.ddo();
+                CurrentColumn = Messages.ddo();
 
                 // UseDefault is kept as DBNull and read back as UseDefault.
                 if (value == Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -275,22 +275,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
-                QcuuO = Messages.cya();
+                CurrentColumn = Messages.cya();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
                 else
-                    return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[QcuuO];
+                    return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.cya();
+                CurrentColumn = Messages.cya();
 
                 // Identity is the default user id query and is never written to the cell.
                 if (value == Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -299,21 +299,21 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
-                QcuuO = Messages.ddm();
+                CurrentColumn = Messages.ddm();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 else
-                    return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FailSafeActionType)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.ddm();
+                CurrentColumn = Messages.ddm();
 
                 if (value == Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -326,13 +326,13 @@ namespace App.Models {
                     // Any exception in this block, not only a missing column, makes the getter
                     // return true.
                     if (!HasRow()) return true;
-                    QcuuO = Messages.ddl();
+                    CurrentColumn = Messages.ddl();
 
                     // An unset cell means true. Only an explicitly stored false turns import off.
-                    if (System.DBNull.Value.Equals(Row[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                         return true;
                     else
-                        return (bool)Row[QcuuO];
+                        return (bool)Row[CurrentColumn];
                 }
                 catch 
                 {
@@ -343,10 +343,10 @@ namespace App.Models {
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.ddl();
+                CurrentColumn = Messages.ddl();
                 // Both true and false are stored as given. There is no way to clear the cell back
                 // to DBNull through this setter.
-                Row[QcuuO] = value;
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -355,19 +355,19 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return true;
-                QcuuO = Messages.cxt();
+                CurrentColumn = Messages.cxt();
 
                 // As with ShouldImport, unset reads as true.
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return true;
                 else
-                    return (bool)Row[QcuuO];
+                    return (bool)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.cxt();
+                CurrentColumn = Messages.cxt();
                 // Stored as given, like ShouldImport. Once set, the cell keeps a real boolean.
-                Row[QcuuO] = value;
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -444,22 +444,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return CheckinCommentsOptions.None;
-                QcuuO = Messages.dct();
+                CurrentColumn = Messages.dct();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return CheckinCommentsOptions.None;
                 else
-                    return (CheckinCommentsOptions)Row[QcuuO];
+                    return (CheckinCommentsOptions)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dct();
+                CurrentColumn = Messages.dct();
 
                 // None is the default and is stored as DBNull.
                 if (value == CheckinCommentsOptions.None)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -468,22 +468,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return ExistingFileSettingsOptions.DontOverwrite;
-                QcuuO = Messages.dcs();
+                CurrentColumn = Messages.dcs();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return ExistingFileSettingsOptions.DontOverwrite;
                 else
-                    return (ExistingFileSettingsOptions)Row[QcuuO];
+                    return (ExistingFileSettingsOptions)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dcs();
+                CurrentColumn = Messages.dcs();
 
                 // DontOverwrite is the default. An unset cell reads as DontOverwrite.
                 if (value == ExistingFileSettingsOptions.DontOverwrite)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -492,22 +492,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return CheckedOutUserOptions.LeaveAsIs;
-                QcuuO = Messages.dcr();
+                CurrentColumn = Messages.dcr();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return CheckedOutUserOptions.LeaveAsIs;
                 else
-                    return (CheckedOutUserOptions)Row[QcuuO];
+                    return (CheckedOutUserOptions)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dcr();
+                CurrentColumn = Messages.dcr();
 
                 // LeaveAsIs is never stored. It reads back from DBNull.
                 if (value == CheckedOutUserOptions.LeaveAsIs)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -516,21 +516,21 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return DocumentStatusOptions.CheckIn;
-                QcuuO = Messages.dcq();
+                CurrentColumn = Messages.dcq();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return DocumentStatusOptions.CheckIn;
                 else
-                    return (DocumentStatusOptions)Row[QcuuO];
+                    return (DocumentStatusOptions)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dcq();
+                CurrentColumn = Messages.dcq();
 
                 if (value == DocumentStatusOptions.CheckIn)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -539,22 +539,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return "";
-                QcuuO = Messages.dcb();
+                CurrentColumn = Messages.dcb();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return Row[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dcb();
+                CurrentColumn = Messages.dcb();
 
                 // "" clears the cell, and an unset cell reads as "".
                 if(value == "")
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -563,29 +563,29 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return 0;
-                QcuuO = Messages.dcp();
+                CurrentColumn = Messages.dcp();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return 0;
                 else
                 {
                     int majorVersion;
                     // The cell is an Int32 column, so this unboxing cast holds for any stored
                     // value.
-                    majorVersion = (int) Row[QcuuO];
+                    majorVersion = (int) Row[CurrentColumn];
                     return majorVersion;
                 }
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dcp();
+                CurrentColumn = Messages.dcp();
 
                 // Zero and negative values clear the cell, and the getter then gives 0. For
                 // example, setting -3 reads back as 0 and setting 4 reads back as 4.
                 if (value <= 0) 
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -594,22 +594,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return false;
-                QcuuO = Messages.dco();
+                CurrentColumn = Messages.dco();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return false;
                 else
-                    return (bool)Row[QcuuO];
+                    return (bool)Row[CurrentColumn];
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dco();
+                CurrentColumn = Messages.dco();
 
                 // Only true is ever stored. false clears the cell, which reads back as false.
                 if (value == false) {
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 } else {
-                    Row[QcuuO] = true;
+                    Row[CurrentColumn] = true;
                 }
             }
         }
@@ -622,12 +622,12 @@ namespace App.Models {
                 {
                     // Any exception here yields false, the same value an unset cell gives.
                     if (!HasRow()) return false;
-                    QcuuO = Messages.dcn();
+                    CurrentColumn = Messages.dcn();
 
-                    if (System.DBNull.Value.Equals(Row[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                         return false;
                     else
-                        return (bool)Row[QcuuO];
+                        return (bool)Row[CurrentColumn];
                 }
                 catch 
                 {
@@ -640,8 +640,8 @@ namespace App.Models {
             // value.
             set {
                 EnsureRow();
-                QcuuO = Messages.dcn();
-                Row[QcuuO] = value;
+                CurrentColumn = Messages.dcn();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -650,22 +650,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return "";
-                QcuuO = Messages.cqv();
+                CurrentColumn = Messages.cqv();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return Row[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.cqv();
+                CurrentColumn = Messages.cqv();
 
                 // "" is stored as DBNull and reads back as "".
                 if(value == "")
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -676,19 +676,19 @@ namespace App.Models {
                 // When unset, the value is Messages.ckh(), not "". It is the only string property
                 // here whose default is not empty.
                 if (!HasRow()) return Messages.ckh();
-                QcuuO = Messages.dcm();
+                CurrentColumn = Messages.dcm();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return Messages.ckh();
                 else
-                    return (string)Row[QcuuO];
+                    return (string)Row[CurrentColumn];
             }
             // Stored as given. Setting "" keeps "" and does not fall back to Messages.ckh(). Only
             // DBNull brings that default back.
             set {
                 EnsureRow();
-                QcuuO = Messages.dcm();
-                Row[QcuuO] = value;
+                CurrentColumn = Messages.dcm();
+                Row[CurrentColumn] = value;
             }
         }
 
@@ -701,12 +701,12 @@ namespace App.Models {
                 try
                 {
                     if (!HasRow()) return maxFileSize;
-                    QcuuO = Messages.dcl();
+                    CurrentColumn = Messages.dcl();
 
-                    if (System.DBNull.Value.Equals(Row[QcuuO]))
+                    if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                         return maxFileSize;
                     else
-                        maxFileSize = (long)Row[QcuuO];
+                        maxFileSize = (long)Row[CurrentColumn];
                 }
                 catch
                 {
@@ -717,14 +717,14 @@ namespace App.Models {
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dcl();
+                CurrentColumn = Messages.dcl();
 
                 // Zero and negative values clear the cell, which then reads back as 1, not 0. For
                 // example, setting 0 gives 1 and setting 2048 gives 2048.
                 if (value <= 0)
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -733,22 +733,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return "";
-                QcuuO = Messages.dck();
+                CurrentColumn = Messages.dck();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return Row[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dck();
+                CurrentColumn = Messages.dck();
 
                 // "" is kept as DBNull. TargetPath reads back "" either way.
                 if(value == "")
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 
@@ -757,22 +757,22 @@ namespace App.Models {
         {
             get {
                 if (!HasRow()) return "";
-                QcuuO = Messages.dcj();
+                CurrentColumn = Messages.dcj();
 
-                if (System.DBNull.Value.Equals(Row[QcuuO]))
+                if (System.DBNull.Value.Equals(Row[CurrentColumn]))
                     return "";
                 else
-                    return Row[QcuuO].ToString();
+                    return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = Messages.dcj();
+                CurrentColumn = Messages.dcj();
 
                 // "" clears the cell, and an unset SourcePath reads as "".
                 if(value == "")
-                    Row[QcuuO] = System.DBNull.Value;
+                    Row[CurrentColumn] = System.DBNull.Value;
                 else
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
             }
         }
 

@@ -37,19 +37,19 @@ namespace App.Models
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cxc();
-				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Messages.cxc();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cxc();
+				this.CurrentColumn = Messages.cxc();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool AllowAppend
@@ -60,19 +60,19 @@ namespace App.Models
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cxb();
-				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Messages.cxb();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cxb();
+				this.CurrentColumn = Messages.cxb();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool AllowDelete
@@ -83,19 +83,19 @@ namespace App.Models
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cxa();
-				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Messages.cxa();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cxa();
+				this.CurrentColumn = Messages.cxa();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = value;
+					this.Row[this.CurrentColumn] = value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

@@ -35,19 +35,19 @@ namespace App.Models
                 if (base.HasRow())
                 {
 
-                    // QcuuO is shared by every accessor, so each one sets its own key just before
+                    // CurrentColumn is shared by every accessor, so each one sets its own key just before
                     // indexing the row.
-                    QcuuO = Messages.cwl();
+                    CurrentColumn = Messages.cwl();
 
                     // DBNull means the value was never set or was cleared, and the AppPaths value
                     // stands in.
-                    if (DBNull.Value.Equals(Row[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return AppPaths.__nd5cd44803e992bab0b06305a();
                     }
                     else
                     {
-                        return Row[QcuuO].ToString(); // Name
+                        return Row[CurrentColumn].ToString(); // Name
                     }
 
                 }
@@ -60,18 +60,18 @@ namespace App.Models
             {
                 base.EnsureRow();
 
-                QcuuO = Messages.cwl();
+                CurrentColumn = Messages.cwl();
 
 
                 // An empty name is stored as DBNull, so the getter falls back to the AppPaths
                 // value rather than returning "".
                 if (value == "")
                 {
-                    Row[QcuuO] = DBNull.Value;
+                    Row[CurrentColumn] = DBNull.Value;
                 }
                 else
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
 
 
@@ -84,9 +84,9 @@ namespace App.Models
                 if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwk();
+                    CurrentColumn = Messages.cwk();
 
-                    if (DBNull.Value.Equals(Row[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return MoveOptions.DoNotMove;
                     }
@@ -94,7 +94,7 @@ namespace App.Models
                     {
                         // The column is typed MoveOptions, so the stored object unboxes directly
                         // to the enum.
-                        return (MoveSettings.MoveOptions)(Row[QcuuO]); // MoveMode
+                        return (MoveSettings.MoveOptions)(Row[CurrentColumn]); // MoveMode
                     }
 
                 }
@@ -107,17 +107,17 @@ namespace App.Models
             {
                 base.EnsureRow();
 
-                QcuuO = Messages.cwk();
+                CurrentColumn = Messages.cwk();
 
 
                 // Zero is stored as DBNull, and the getter reads DBNull back as DoNotMove.
                 if ((int)(value) == 0)
                 {
-                    Row[QcuuO] = DBNull.Value;
+                    Row[CurrentColumn] = DBNull.Value;
                 }
                 else
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
 
 
@@ -130,16 +130,16 @@ namespace App.Models
                 if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwj();
+                    CurrentColumn = Messages.cwj();
 
                     // An unset column reads as true, so a missing value enables this option.
-                    if (DBNull.Value.Equals(Row[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(Row[QcuuO]); // Enabled
+                        return (System.Boolean)(Row[CurrentColumn]); // Enabled
                     }
 
                 }
@@ -152,17 +152,17 @@ namespace App.Models
             {
                 base.EnsureRow();
 
-                QcuuO = Messages.cwj();
+                CurrentColumn = Messages.cwj();
 
                 // True and false are both written as given; only a column never set reads as the
                 // default true.
                 if ((Boolean)(value) == false)
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
                 else
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -173,15 +173,15 @@ namespace App.Models
                 if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwi();
+                    CurrentColumn = Messages.cwi();
 
-                    if (DBNull.Value.Equals(Row[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(Row[QcuuO]); // ShowPrompt
+                        return (System.Boolean)(Row[CurrentColumn]); // ShowPrompt
                     }
 
                 }
@@ -194,15 +194,15 @@ namespace App.Models
             {
                 base.EnsureRow();
 
-                QcuuO = Messages.cwi();
+                CurrentColumn = Messages.cwi();
 
                 if ((Boolean)(value) == false)
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
                 else
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -213,15 +213,15 @@ namespace App.Models
                 if (base.HasRow())
                 {
 
-                    QcuuO = Messages.cwh();
+                    CurrentColumn = Messages.cwh();
 
-                    if (DBNull.Value.Equals(Row[QcuuO]))
+                    if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
                         return true;
                     }
                     else
                     {
-                        return (System.Boolean)(Row[QcuuO]); // ExtraOption
+                        return (System.Boolean)(Row[CurrentColumn]); // ExtraOption
                     }
 
                 }
@@ -234,15 +234,15 @@ namespace App.Models
             {
                 base.EnsureRow();
 
-                QcuuO = Messages.cwh();
+                CurrentColumn = Messages.cwh();
 
                 if ((Boolean)(value) == false)
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
                 else
                 {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }

@@ -56,23 +56,23 @@ namespace App.Models
 				{
 					return "";
 				}
-				this.QcuuO = Messages.coh();
-				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Messages.coh();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.Row[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.coh();
+				this.CurrentColumn = Messages.coh();
 				if (value == "")
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public string Url
@@ -83,23 +83,23 @@ namespace App.Models
 				{
 					return "";
 				}
-				this.QcuuO = Messages.cwy();
-				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Messages.cwy();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.Row[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cwy();
+				this.CurrentColumn = Messages.cwy();
 				if (value == "")
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public string Description
@@ -110,23 +110,23 @@ namespace App.Models
 				{
 					return "";
 				}
-				this.QcuuO = Messages.cwx();
-				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Messages.cwx();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.Row[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cwx();
+				this.CurrentColumn = Messages.cwx();
 				if (value == "")
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		/// <summary>
@@ -138,8 +138,8 @@ namespace App.Models
 		{
 			get
 			{
-				this.QcuuO = Messages.cwt();
-				if (DBNull.Value.Equals(this.Row[this.QcuuO]) || Convert.ToBoolean(this.Row[this.QcuuO]))
+				this.CurrentColumn = Messages.cwt();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]) || Convert.ToBoolean(this.Row[this.CurrentColumn]))
 				{
 					return Messages.cwu();
 				}
@@ -164,14 +164,14 @@ namespace App.Models
 				{
 					return true;
 				}
-				this.QcuuO = Messages.cwt();
-				return DBNull.Value.Equals(this.Row[this.QcuuO]) || Convert.ToBoolean(this.Row[this.QcuuO]);
+				this.CurrentColumn = Messages.cwt();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || Convert.ToBoolean(this.Row[this.CurrentColumn]);
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cwt();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Messages.cwt();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool IsRequired
@@ -182,14 +182,14 @@ namespace App.Models
 				{
 					return false;
 				}
-				this.QcuuO = Messages.cws();
-				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && Convert.ToBoolean(this.Row[this.QcuuO]);
+				this.CurrentColumn = Messages.cws();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && Convert.ToBoolean(this.Row[this.CurrentColumn]);
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cws();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Messages.cws();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public string Label
@@ -200,23 +200,23 @@ namespace App.Models
 				{
 					return "";
 				}
-				this.QcuuO = Messages.cwr();
-				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Messages.cwr();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return "";
 				}
-				return this.Row[this.QcuuO].ToString();
+				return this.Row[this.CurrentColumn].ToString();
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cwr();
+				this.CurrentColumn = Messages.cwr();
 				if (value == "")
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		public bool IsDefault
@@ -227,14 +227,14 @@ namespace App.Models
 				{
 					return false;
 				}
-				this.QcuuO = Messages.cwq();
-				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && Convert.ToBoolean(this.Row[this.QcuuO]);
+				this.CurrentColumn = Messages.cwq();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && Convert.ToBoolean(this.Row[this.CurrentColumn]);
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cwq();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Messages.cwq();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		/// <summary>
@@ -249,23 +249,23 @@ namespace App.Models
 				{
 					return StsProvider.Tenant;
 				}
-				this.QcuuO = Messages.cwp();
-				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Messages.cwp();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return StsProvider.Tenant;
 				}
-				return (StsProvider)this.Row[this.QcuuO];
+				return (StsProvider)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.cwp();
+				this.CurrentColumn = Messages.cwp();
 				if (value == StsProvider.Tenant)
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 		/// <summary>
@@ -280,23 +280,23 @@ namespace App.Models
 				{
 					return SPAuthenticationMode.Office365Authentication;
 				}
-				this.QcuuO = Messages.Ю();
-				if (DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Messages.Ю();
+				if (DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
 					return SPAuthenticationMode.Office365Authentication;
 				}
-				return (SPAuthenticationMode)this.Row[this.QcuuO];
+				return (SPAuthenticationMode)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				this.EnsureRow();
-				this.QcuuO = Messages.Ю();
+				this.CurrentColumn = Messages.Ю();
 				if (value == SPAuthenticationMode.Office365Authentication)
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

@@ -47,23 +47,23 @@ namespace App.Permissions
 				{
 					return NTFSMappingOptions.DoNotAssignNTFSPermissions;
 				}
-				this.QcuuO = Resources.Messages.dei();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dei();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (NTFSMappingOptions)this.Row[this.QcuuO];
+					return (NTFSMappingOptions)this.Row[this.CurrentColumn];
 				}
 				return NTFSMappingOptions.DoNotAssignNTFSPermissions;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.dei();
+				this.CurrentColumn = Resources.Messages.dei();
 				if (value == default(NTFSMappingOptions))
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -75,23 +75,23 @@ namespace App.Permissions
 				{
 					return LevelofAssignment.Item;
 				}
-				this.QcuuO = Resources.Messages.deh();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.deh();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (LevelofAssignment)this.Row[this.QcuuO];
+					return (LevelofAssignment)this.Row[this.CurrentColumn];
 				}
 				return LevelofAssignment.Item;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.deh();
+				this.CurrentColumn = Resources.Messages.deh();
 				if (value == LevelofAssignment.Item)
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -103,23 +103,23 @@ namespace App.Permissions
 				{
 					return AssignmentOption.RespectiveLevels;
 				}
-				this.QcuuO = Resources.Messages.deg();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.deg();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (AssignmentOption)this.Row[this.QcuuO];
+					return (AssignmentOption)this.Row[this.CurrentColumn];
 				}
 				return AssignmentOption.RespectiveLevels;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.deg();
+				this.CurrentColumn = Resources.Messages.deg();
 				if (value == default(AssignmentOption))
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -131,23 +131,23 @@ namespace App.Permissions
 				{
 					return BreakInheritanceOptions.Break;
 				}
-				this.QcuuO = Resources.Messages.def();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.def();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (BreakInheritanceOptions)this.Row[this.QcuuO];
+					return (BreakInheritanceOptions)this.Row[this.CurrentColumn];
 				}
 				return BreakInheritanceOptions.Break;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.def();
+				this.CurrentColumn = Resources.Messages.def();
 				if (value == BreakInheritanceOptions.Break)
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -159,23 +159,23 @@ namespace App.Permissions
 				{
 					return BreakInheritanceandAssignOptions.List;
 				}
-				this.QcuuO = Resources.Messages.dee();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dee();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (BreakInheritanceandAssignOptions)this.Row[this.QcuuO];
+					return (BreakInheritanceandAssignOptions)this.Row[this.CurrentColumn];
 				}
 				return BreakInheritanceandAssignOptions.List;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.dee();
+				this.CurrentColumn = Resources.Messages.dee();
 				if (value == default(BreakInheritanceandAssignOptions))
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -187,23 +187,23 @@ namespace App.Permissions
 				{
 					return ConsolidateandAssignOptions.List;
 				}
-				this.QcuuO = Resources.Messages.ded();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ded();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (ConsolidateandAssignOptions)this.Row[this.QcuuO];
+					return (ConsolidateandAssignOptions)this.Row[this.CurrentColumn];
 				}
 				return ConsolidateandAssignOptions.List;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.ded();
+				this.CurrentColumn = Resources.Messages.ded();
 				if (value == default(ConsolidateandAssignOptions))
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -215,23 +215,23 @@ namespace App.Permissions
 				{
 					return SharePermissionsOptions.AssignNTFS;
 				}
-				this.QcuuO = Resources.Messages.cgt();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.cgt();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (SharePermissionsOptions)this.Row[this.QcuuO];
+					return (SharePermissionsOptions)this.Row[this.CurrentColumn];
 				}
 				return SharePermissionsOptions.AssignNTFS;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.cgt();
+				this.CurrentColumn = Resources.Messages.cgt();
 				if (value == default(SharePermissionsOptions))
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -243,23 +243,23 @@ namespace App.Permissions
 				{
 					return PermissionsExistingOptions.Skip;
 				}
-				this.QcuuO = Resources.Messages.dec();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dec();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (PermissionsExistingOptions)this.Row[this.QcuuO];
+					return (PermissionsExistingOptions)this.Row[this.CurrentColumn];
 				}
 				return PermissionsExistingOptions.Skip;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.dec();
+				this.CurrentColumn = Resources.Messages.dec();
 				if (value == default(PermissionsExistingOptions))
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -271,23 +271,23 @@ namespace App.Permissions
 				{
 					return SharePermissionAssignmentLevels.List;
 				}
-				this.QcuuO = Resources.Messages.deb();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.deb();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (SharePermissionAssignmentLevels)this.Row[this.QcuuO];
+					return (SharePermissionAssignmentLevels)this.Row[this.CurrentColumn];
 				}
 				return SharePermissionAssignmentLevels.List;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.deb();
+				this.CurrentColumn = Resources.Messages.deb();
 				if (value == SharePermissionAssignmentLevels.List)
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -299,23 +299,23 @@ namespace App.Permissions
 				{
 					return GrantPermissionsOption.Always;
 				}
-				this.QcuuO = Resources.Messages.dea();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.dea();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (GrantPermissionsOption)this.Row[this.QcuuO];
+					return (GrantPermissionsOption)this.Row[this.CurrentColumn];
 				}
 				return GrantPermissionsOption.Always;
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.dea();
+				this.CurrentColumn = Resources.Messages.dea();
 				if (value == default(GrantPermissionsOption))
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = value;
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -327,19 +327,19 @@ namespace App.Permissions
 				{
 					return true;
 				}
-				this.QcuuO = Resources.Messages.ddz();
-				return DBNull.Value.Equals(this.Row[this.QcuuO]) || (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.ddz();
+				return DBNull.Value.Equals(this.Row[this.CurrentColumn]) || (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.ddz();
+				this.CurrentColumn = Resources.Messages.ddz();
 				if (value)
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = false;
+				this.Row[this.CurrentColumn] = false;
 			}
 		}
 
@@ -351,19 +351,19 @@ namespace App.Permissions
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.dek();
-				return !DBNull.Value.Equals(this.Row[this.QcuuO]) && (bool)this.Row[this.QcuuO];
+				this.CurrentColumn = Resources.Messages.dek();
+				return !DBNull.Value.Equals(this.Row[this.CurrentColumn]) && (bool)this.Row[this.CurrentColumn];
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.dek();
+				this.CurrentColumn = Resources.Messages.dek();
 				if (!value)
 				{
-					this.Row[this.QcuuO] = DBNull.Value;
+					this.Row[this.CurrentColumn] = DBNull.Value;
 					return;
 				}
-				this.Row[this.QcuuO] = true;
+				this.Row[this.CurrentColumn] = true;
 			}
 		}
 
@@ -375,18 +375,18 @@ namespace App.Permissions
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddx();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddx();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.Row[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.ddx();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Resources.Messages.ddx();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -398,18 +398,18 @@ namespace App.Permissions
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddw();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddw();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.Row[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.ddw();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Resources.Messages.ddw();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -421,18 +421,18 @@ namespace App.Permissions
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddv();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddv();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.Row[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.ddv();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Resources.Messages.ddv();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -444,18 +444,18 @@ namespace App.Permissions
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddu();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddu();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.Row[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.ddu();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Resources.Messages.ddu();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 
@@ -467,18 +467,18 @@ namespace App.Permissions
 				{
 					return "";
 				}
-				this.QcuuO = Resources.Messages.ddt();
-				if (!DBNull.Value.Equals(this.Row[this.QcuuO]))
+				this.CurrentColumn = Resources.Messages.ddt();
+				if (!DBNull.Value.Equals(this.Row[this.CurrentColumn]))
 				{
-					return (string)this.Row[this.QcuuO];
+					return (string)this.Row[this.CurrentColumn];
 				}
 				return "";
 			}
 			set
 			{
 				base.EnsureRow();
-				this.QcuuO = Resources.Messages.ddt();
-				this.Row[this.QcuuO] = value;
+				this.CurrentColumn = Resources.Messages.ddt();
+				this.Row[this.CurrentColumn] = value;
 			}
 		}
 	}

@@ -49,21 +49,21 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
-                QcuuO = FieldNames.bbf();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bbf();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions)(Row[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions)(Row[CurrentColumn]));
             }
             set {
                 // Every setter calls this before writing to the row.
                 EnsureRow();
-                QcuuO = FieldNames.bbf();
+                CurrentColumn = FieldNames.bbf();
                 if ((((int)(value)) == 0)) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -77,20 +77,20 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
-                QcuuO = FieldNames.bbe();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bbe();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(Row[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(Row[CurrentColumn]));
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bbe();
+                CurrentColumn = FieldNames.bbe();
                 if ((((int)(value)) == 0)) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -104,20 +104,20 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
-                QcuuO = FieldNames.bbd();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bbd();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(Row[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(Row[CurrentColumn]));
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bbd();
+                CurrentColumn = FieldNames.bbd();
                 if ((((int)(value)) == 0)) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -132,22 +132,22 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
-                QcuuO = FieldNames.bbc();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bbc();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
-                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(Row[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(Row[CurrentColumn]));
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bbc();
+                CurrentColumn = FieldNames.bbc();
                 // The test is against the CheckIn member, not against zero as in the other enum
                 // setters.
                 if ((value == global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn)) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -161,20 +161,20 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bbb();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bbb();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bbb();
+                CurrentColumn = FieldNames.bbb();
                 if ((((string)(value)) == "")) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -188,22 +188,22 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return 0;
                 }
-                QcuuO = FieldNames.bba();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bba();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return 0;
                 }
                 int i = 0;
-                i = ((int)(Row[QcuuO]));
+                i = ((int)(Row[CurrentColumn]));
                 return i;
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bba();
+                CurrentColumn = FieldNames.bba();
                 if ((value <= 0)) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -216,20 +216,20 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return false;
                 }
-                QcuuO = FieldNames.baz();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.baz();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return false;
                 }
-                return ((bool)(Row[QcuuO]));
+                return ((bool)(Row[CurrentColumn]));
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.baz();
+                CurrentColumn = FieldNames.baz();
                 if ((value == false)) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = ((bool)(true));
+                    Row[CurrentColumn] = ((bool)(true));
                 }
             }
         }
@@ -244,11 +244,11 @@ namespace Export.Data {
                     if (!(HasRow())) {
                         return false;
                     }
-                    QcuuO = FieldNames.bay();
-                    if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                    CurrentColumn = FieldNames.bay();
+                    if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                         return false;
                     }
-                    return ((bool)(Row[QcuuO]));
+                    return ((bool)(Row[CurrentColumn]));
                 }
                 catch  {
                     return false;
@@ -256,8 +256,8 @@ namespace Export.Data {
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bay();
-                Row[QcuuO] = ((bool)(value));
+                CurrentColumn = FieldNames.bay();
+                Row[CurrentColumn] = ((bool)(value));
             }
         }
         
@@ -266,20 +266,20 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bax();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bax();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bax();
+                CurrentColumn = FieldNames.bax();
                 if ((((string)(value)) == "")) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = ((string)(value));
+                    Row[CurrentColumn] = ((string)(value));
                 }
             }
         }
@@ -294,16 +294,16 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return FieldNames.baw();
                 }
-                QcuuO = FieldNames.bav();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bav();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return FieldNames.baw();
                 }
-                return ((string)(Row[QcuuO]));
+                return ((string)(Row[CurrentColumn]));
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bav();
-                Row[QcuuO] = ((string)(value));
+                CurrentColumn = FieldNames.bav();
+                Row[CurrentColumn] = ((string)(value));
             }
         }
         
@@ -318,11 +318,11 @@ namespace Export.Data {
                     if (!(HasRow())) {
                         return ((long)(1));
                     }
-                    QcuuO = FieldNames.bau();
-                    if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                    CurrentColumn = FieldNames.bau();
+                    if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                         return ((long)(1));
                     }
-                    i = ((long)(Row[QcuuO]));
+                    i = ((long)(Row[CurrentColumn]));
                 }
                 catch  {
                     i = ((long)(1));
@@ -331,12 +331,12 @@ namespace Export.Data {
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bau();
+                CurrentColumn = FieldNames.bau();
                 if ((value <= 0)) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -346,20 +346,20 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bat();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bat();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bat();
+                CurrentColumn = FieldNames.bat();
                 if ((((string)(value)) == "")) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }
@@ -369,20 +369,20 @@ namespace Export.Data {
                 if (!(HasRow())) {
                     return "";
                 }
-                QcuuO = FieldNames.bas();
-                if ((System.DBNull.Value.Equals(Row[QcuuO]))) {
+                CurrentColumn = FieldNames.bas();
+                if ((System.DBNull.Value.Equals(Row[CurrentColumn]))) {
                     return "";
                 }
-                return Row[QcuuO].ToString();
+                return Row[CurrentColumn].ToString();
             }
             set {
                 EnsureRow();
-                QcuuO = FieldNames.bas();
+                CurrentColumn = FieldNames.bas();
                 if ((((string)(value)) == "")) {
-                    Row[QcuuO] = global::System.Convert.DBNull;
+                    Row[CurrentColumn] = global::System.Convert.DBNull;
                 }
                 else {
-                    Row[QcuuO] = value;
+                    Row[CurrentColumn] = value;
                 }
             }
         }

@@ -34,11 +34,11 @@ if (!HasRow())
     return "";
 
 // Get column name
-QcuuO = ImportMessages.bda();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bda();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return "";
 else
-    return Row[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
@@ -46,11 +46,11 @@ else
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bda();
+CurrentColumn = ImportMessages.bda();
 if (value == "") 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public string SecondaryText {get {
 
@@ -58,22 +58,22 @@ if (!HasRow())
     return "";
 
 // Get column name
-QcuuO = ImportMessages.bcz();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bcz();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return "";
 else
-    return Row[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcz();
+CurrentColumn = ImportMessages.bcz();
 if (value == "") 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }
@@ -105,22 +105,22 @@ if (!HasRow())
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bcu();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bcu();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcu();
+CurrentColumn = ImportMessages.bcu();
 if (value == true) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 /// <summary>
 /// The default is false, so only true is stored. The else branch writes the literal true, which is
@@ -132,22 +132,22 @@ if (!HasRow())
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bct();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bct();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bct();
+CurrentColumn = ImportMessages.bct();
 if (value == false) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 /// <summary>
 /// As with IsVisible, true is the default and is kept as an empty cell.
@@ -158,22 +158,22 @@ if (!HasRow())
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bcs();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bcs();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcs();
+CurrentColumn = ImportMessages.bcs();
 if (value == true) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool IsPinned {get {
 
@@ -181,22 +181,22 @@ if (!HasRow())
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bcr();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bcr();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcr();
+CurrentColumn = ImportMessages.bcr();
 if (value == false) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 public bool IsSelected {get {
 
@@ -204,22 +204,22 @@ if (!HasRow())
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bcq();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bcq();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcq();
+CurrentColumn = ImportMessages.bcq();
 if (value == false) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 /// <summary>
 /// Uses the same column name source as MoveRuleTable.SkipExisting, but the default here is false.
@@ -230,22 +230,22 @@ if (!HasRow())
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bbj();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbj();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbj();
+CurrentColumn = ImportMessages.bbj();
 if (value == false) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = true;
+	Row[CurrentColumn] = true;
 }}
 public string Title {get {
 
@@ -253,22 +253,22 @@ if (!HasRow())
     return "";
 
 // Get column name
-QcuuO = ImportMessages.bbb();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbb();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return "";
 else
-    return Row[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbb();
+CurrentColumn = ImportMessages.bbb();
 if (value == "") 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public int Priority {get {
 
@@ -276,14 +276,14 @@ if (!HasRow())
     return 0;
 
 // Get column name
-QcuuO = ImportMessages.bcp();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bcp();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return 0;
 else {
 	int precedence;
 	// The column holds text, so the stored number is parsed back. Text that does not parse as an
 	// int leaves precedence at 0, the same result as an empty cell.
-	int.TryParse(Row[QcuuO].ToString(),out precedence);
+	int.TryParse(Row[CurrentColumn].ToString(),out precedence);
 	return precedence;
 }
 }set{
@@ -291,13 +291,13 @@ else {
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bcp();
+CurrentColumn = ImportMessages.bcp();
 // Zero and negatives are never stored. Setting -5 empties the cell, and the getter then returns 0,
 // not -5.
 if (value <= 0 ) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }
@@ -327,22 +327,22 @@ if (!HasRow())
     return false;
 
 // Get column name
-QcuuO = ImportMessages.bbr();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbr();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return false;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbr();
+CurrentColumn = ImportMessages.bbr();
 if (value == false) 
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool IsVerified {get {
 
@@ -350,22 +350,22 @@ if (!HasRow())
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbq();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbq();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbq();
+CurrentColumn = ImportMessages.bbq();
 if (value == false) 
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }
@@ -394,22 +394,22 @@ if (!HasRow())
     return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
 
 // Get column name
-QcuuO = ImportMessages.bbl();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbl();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
 else
-    return Row[QcuuO].ToString();
+    return Row[CurrentColumn].ToString();
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbl();
+CurrentColumn = ImportMessages.bbl();
 if (value == "") 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public MoveRuleTable.MoveOptions MoveMode {get {
 
@@ -417,23 +417,23 @@ if (!HasRow())
     return MoveRuleTable.MoveOptions.DoNotMove;
 
 // Get column name
-QcuuO = ImportMessages.bbk();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbk();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return MoveRuleTable.MoveOptions.DoNotMove;
 else
-    return (MoveRuleTable.MoveOptions)Row[QcuuO];
+    return (MoveRuleTable.MoveOptions)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbk();
+CurrentColumn = ImportMessages.bbk();
 // DoNotMove is the default and is kept as an empty cell.
 if (value == MoveRuleTable.MoveOptions.DoNotMove) 
-	Row[QcuuO] = DBNull.Value;
+	Row[CurrentColumn] = DBNull.Value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool SkipExisting {get {
 
@@ -441,22 +441,22 @@ if (!HasRow())
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbj();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbj();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbj();
+CurrentColumn = ImportMessages.bbj();
 if (value == false) 
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool KeepSource {get {
 
@@ -464,22 +464,22 @@ if (!HasRow())
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbi();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbi();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbi();
+CurrentColumn = ImportMessages.bbi();
 if (value == false) 
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 public bool IsEnabled {get {
 
@@ -487,22 +487,22 @@ if (!HasRow())
     return true;
 
 // Get column name
-QcuuO = ImportMessages.bbh();
-if (DBNull.Value.Equals(Row[QcuuO]))
+CurrentColumn = ImportMessages.bbh();
+if (DBNull.Value.Equals(Row[CurrentColumn]))
 	return true;
 else
-    return (bool)Row[QcuuO];
+    return (bool)Row[CurrentColumn];
 
 }set{
 
 EnsureRow();
 
 // Get column name
-QcuuO = ImportMessages.bbh();
+CurrentColumn = ImportMessages.bbh();
 if (value == false) 
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 else
-	Row[QcuuO] = value;
+	Row[CurrentColumn] = value;
 }}
 #endregion
 }
