@@ -7,7 +7,7 @@ namespace EvalCounter
     using System.Security.Principal;
     using System.Threading;
     using c;
-    using __na20a411797ef57c2117596ae;
+    using LogAccess;
 
     /// <summary>
     /// Evaluation components.

@@ -1,6 +1,6 @@
 using Pelvera.Windows.Application.Logging;
 
-namespace __na20a411797ef57c2117596ae
+namespace LogAccess
 {
 	/// <summary>
 	/// The application's error log writer under the name that the list exporter, updater and evaluation

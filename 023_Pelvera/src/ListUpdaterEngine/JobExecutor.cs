@@ -467,7 +467,7 @@ namespace ListUpdaterEngine
             {
                 // Errors are logged but not thrown, so a failed check reports nothing missing for
                 // this field.
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aju(), exception.Message);
+                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aju(), exception.Message);
             }
             finally
             {
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                 {
                     result = false;
                     contentType = null;
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajq(), exception.Message);
+                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajq(), exception.Message);
                 }
                 finally
                 {
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             catch (Exception exception)
             {
                 result = null;
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.ajp(), exception.Message);
+                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.ajp(), exception.Message);
             }
             return result;
         }
@@ -668,7 +668,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajo(), exception.Message);
+                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajo(), exception.Message);
             }
             // fd must not be null here. null != string.Empty would count as an error.
             this.ec = this.fd != string.Empty;
@@ -815,7 +815,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajn(), exception.Message);
+                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajn(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }
@@ -891,7 +891,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajm(), exception.Message);
+                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajm(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }

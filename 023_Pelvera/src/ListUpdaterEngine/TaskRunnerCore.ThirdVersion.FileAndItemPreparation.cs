@@ -5,7 +5,7 @@ using Pelvera.DocKIT.AllList.Updating.Model.FileOptions;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting;
 using __n9571a7e38acef1757c493517;
-using __na20a411797ef57c2117596ae;
+using LogAccess;
 
 namespace ListUpdaterEngine
 {

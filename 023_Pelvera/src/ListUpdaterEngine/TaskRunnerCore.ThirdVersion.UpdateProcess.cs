@@ -8,7 +8,7 @@ using Pelvera.DocKIT.AllList;
 using Pelvera.DocKIT.AllList.Updating.Model;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application;
-using __na20a411797ef57c2117596ae;
+using LogAccess;
 using __n69dfa637ed187d595d4ec424;
 using __n7c39e98d38fce0853e82c4d1;
 using __n8831e52a606fea458d2c00e5;

@@ -4,7 +4,7 @@ namespace Pelvera.SPListX.Exporting {
     using System.IO;
     using System.IO.Compression;
     using __na963f81adc3205f5338c655e;
-    using __na20a411797ef57c2117596ae;
+    using LogAccess;
     using __n9571a7e38acef1757c493517;
 
     public partial class ListExporter : u, C0mct, IMetadataTracker {

@@ -4,7 +4,7 @@ namespace Pelvera.SPListX.Exporting
     using b = BtMNGZ.ar;
     using __nb4d7df16034c50d179745818;
     using __n8831e52a606fea458d2c00e5;
-    using __na20a411797ef57c2117596ae;
+    using LogAccess;
     using __n9571a7e38acef1757c493517;
     using TextUtilities;
     using Lrplb;

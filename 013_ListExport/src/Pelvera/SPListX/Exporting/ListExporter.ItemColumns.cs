@@ -1,4 +1,4 @@
-using __na20a411797ef57c2117596ae;
+using LogAccess;
 using __na963f81adc3205f5338c655e;
 using __n9571a7e38acef1757c493517;
 using __n8831e52a606fea458d2c00e5;

@@ -1,6 +1,6 @@
 namespace Pelvera.SPListX.Exporting
 {
-	using __na20a411797ef57c2117596ae;
+	using LogAccess;
 	using System;
 	using System.Collections.Generic;
 	using System.Data;

@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SPListX.Exporting;
     using Pelvera.SPListX.Exporting.Model;
     using Pelvera.SPListX.Exporting.ProcessManagement;
-    using __na20a411797ef57c2117596ae;
+    using LogAccess;
 
     /// <summary>
     /// This class is a core class which implements the .SPLIstX suite exporting functionalities.

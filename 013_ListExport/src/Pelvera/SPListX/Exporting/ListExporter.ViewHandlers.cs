@@ -6,7 +6,7 @@ namespace Pelvera.SPListX.Exporting
 	using System.Xml;
 	using Pelvera.SPListX;
 	using Pelvera.SPListX.Exporting;
-	using __na20a411797ef57c2117596ae;
+	using LogAccess;
 	using __n9571a7e38acef1757c493517;
 	using __n8831e52a606fea458d2c00e5;
 	using Pelvera.SPListX.Exporting.ProcessManagement;
