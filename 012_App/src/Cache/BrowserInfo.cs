@@ -36,7 +36,7 @@ namespace Cache
             {
                 // Picks a different key path for 64-bit and 32-bit processes.
                 string keyPath = System.Environment.Is64BitProcess ? a.au.Ι() : a.au.Θ();
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(a.au.Κ(), a.au.Λ(), keyPath);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(a.au.Κ(), a.au.Λ(), keyPath);
                 //Open Registry
                 using (RegistryKey key = Registry.LocalMachine.OpenSubKey(keyPath))
                 {
@@ -60,7 +60,7 @@ namespace Cache
             catch (Exception ex)
             {
                 version = a.au.Η();
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(a.au.lm(), a.au.lp(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(a.au.lm(), a.au.lp(), ex.Message);
             }
             return version;
         }

@@ -94,7 +94,7 @@ namespace EvalCounter
                 {
                     // On failure the result is whatever num held, 0 unless the read had already
                     // finished.
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(am.ю(), am.ђ(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(am.ю(), am.ђ(), ex.Message);
                 }
                 finally
                 {
@@ -162,7 +162,7 @@ namespace EvalCounter
                 }
                 catch (Exception exception)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(am.ю(), am.ё(), exception.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(am.ю(), am.ё(), exception.Message);
                 }
                 finally
                 {
@@ -184,7 +184,7 @@ namespace EvalCounter
             catch (Exception exception)
             {
                 flag = false;
-                __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(am.ю(), am.я(), exception.Message);
+                ErrorLogAccess.GetErrorLogWriter().WriteToLog(am.ю(), am.я(), exception.Message);
             }
             finally
             {

@@ -81,13 +81,13 @@ namespace a {
                         try {
                             text = vj.handledItemCount.ToString();
                         } catch (Exception ex) {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.Ң(), bo.ң(), ex.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.Ң(), bo.ң(), ex.Message);
                         }
                         vj.ResultRemarks = string.Concat(bo.Ү(), text, bo.ү());
                         vj.oJu9V();
                     }
                 } catch (Exception ex2) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.Ұ(), bo.ң(), ex2.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.Ұ(), bo.ң(), ex2.Message);
                 }
             }
             
@@ -139,7 +139,7 @@ namespace a {
                 try {
                     itemExporter.OnExport((object)result as ListItemRequestResult);
                 } catch (Exception ex) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.қ(), bo.Ҝ(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.қ(), bo.Ҝ(), ex.Message);
                 }
             }
             
@@ -158,7 +158,7 @@ namespace a {
                             // Persisted on the shared task state, so requests built afterwards
                             // start in threshold-safe mode from their constructor.
                             vj.jt.dbd = true;
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.џ(), bo.җ(), bo.Қ());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.џ(), bo.җ(), bo.Қ());
                             return;
                         }
                         return;
@@ -205,7 +205,7 @@ namespace a {
                         result = new ListItemExportTask.FallbackItemExporter(vl, vj);
                     }
                 } catch (Exception ex) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.Ғ(), bo.ғ(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.Ғ(), bo.ғ(), ex.Message);
                 }
                 bool flag4 = result == null;
                 if (flag4) {
@@ -233,7 +233,7 @@ namespace a {
                     // Raised after eaBt so the listener sees the updated status and position.
                     vj.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
                 } catch (Exception ex) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.џ(), bo.Ґ(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.џ(), bo.Ґ(), ex.Message);
                 }
             }
         }
@@ -252,7 +252,7 @@ namespace a {
                         vn.Export(itemResult);
                     }
                 } catch (Exception ex) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.њ(), bo.љ(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.њ(), bo.љ(), ex.Message);
                 }
             }
         }
@@ -276,7 +276,7 @@ namespace a {
                 try {
                     vo.Export(itemResult);
                 } catch (Exception ex) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bo.ј(), bo.љ(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bo.ј(), bo.љ(), ex.Message);
                 }
             }
         }

@@ -467,7 +467,7 @@ namespace ListUpdaterEngine
             {
                 // Errors are logged but not thrown, so a failed check reports nothing missing for
                 // this field.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aju(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aju(), exception.Message);
             }
             finally
             {
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
                 {
                     result = false;
                     contentType = null;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajq(), exception.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajq(), exception.Message);
                 }
                 finally
                 {
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             catch (Exception exception)
             {
                 result = null;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.ajp(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.ajp(), exception.Message);
             }
             return result;
         }
@@ -668,7 +668,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajo(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajo(), exception.Message);
             }
             // fd must not be null here. null != string.Empty would count as an error.
             this.ec = this.fd != string.Empty;
@@ -815,7 +815,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajn(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajn(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }
@@ -891,7 +891,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception exception)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ajm(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ajm(), exception.Message);
             }
             this.ec = this.fd != string.Empty;
         }

@@ -187,7 +187,7 @@ namespace ListUpdaterEngine
                     {
                         // A failure in one column is logged and the loop moves to the next column.
                         // That column adds nothing to messages.
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 // The empty string means no messages were collected for this item.
@@ -205,7 +205,7 @@ namespace ListUpdaterEngine
             {
                 // On an outer failure the method also returns the empty string. hasErrors keeps
                 // whatever value it had by then.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -266,7 +266,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -281,7 +281,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -406,7 +406,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -421,7 +421,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -466,7 +466,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.alh(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.alh(), ex.Message);
             }
         }
         /// <summary>
@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.alg(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.alg(), ex.Message);
             }
             return error;
         }
@@ -572,7 +572,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.ale(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.ale(), ex.Message);
             }
             return error;
         }
@@ -626,7 +626,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 error = ex.Message;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.ald(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.ald(), ex.Message);
             }
             return error;
         }
@@ -667,7 +667,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 // If the check throws, the field is treated as writable.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
             }
 
             return false;
@@ -834,7 +834,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
                     }
                 }
                 if (messages.Length == 0)
@@ -849,7 +849,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {

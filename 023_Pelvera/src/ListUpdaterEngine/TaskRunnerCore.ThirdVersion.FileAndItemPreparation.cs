@@ -526,7 +526,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                PSEsA logger = __n0f2a9dcd9667be9004505617.GetErrorLogWriter();
+                PSEsA logger = ErrorLogAccess.GetErrorLogWriter();
                 logger.WriteToLog(u.ui(), u.aoy(), new object[] { u.amv(), ex.Message });
             }
         }
@@ -546,7 +546,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 isEmpty = true;
-                __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.aho(), u.ams(), ex.Message);
+                ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.aho(), u.ams(), ex.Message);
             }
             return isEmpty;
         }

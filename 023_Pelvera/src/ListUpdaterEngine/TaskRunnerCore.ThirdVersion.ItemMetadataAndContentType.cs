@@ -36,7 +36,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aje(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aje(), ex.Message);
             }
         }
         
@@ -156,7 +156,7 @@ namespace ListUpdaterEngine {
                         {
                             success = false;
                             errorMessage = ex.Message;
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiz(), itemUrl, errorMessage);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiz(), itemUrl, errorMessage);
                         }
                         finally
                         {
@@ -358,7 +358,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aix(), ex.Message);
             }
             return false;
         }
@@ -559,7 +559,7 @@ namespace ListUpdaterEngine {
                     }
                     catch (System.Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
                     }
                 }
                 // An empty builder gives string.Empty, which callers can test to see that there
@@ -572,7 +572,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
             }
             finally
             {
@@ -644,7 +644,7 @@ namespace ListUpdaterEngine {
                     }
                     catch (System.Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
                     }
                 }
                 if ((messages.Length == 0))
@@ -655,7 +655,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
             }
             finally
             {
@@ -808,7 +808,7 @@ namespace ListUpdaterEngine {
                     }
                     catch (System.Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
                     }
                 }
                 if ((messages.Length == 0))
@@ -819,7 +819,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aiw(), ex.Message);
             }
             finally
             {
@@ -963,7 +963,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.air(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.air(), ex.Message);
                 return "";
             }
         }
@@ -1031,7 +1031,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.axv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.axv(), ex.Message);
                 return "";
             }
         }
@@ -1076,7 +1076,7 @@ namespace ListUpdaterEngine {
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aim(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aim(), ex.Message);
                 return "";
             }
         }

@@ -95,7 +95,7 @@ namespace ListUpdaterEngine
                     }
                     catch(Exception columnException)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
                     }
                 }
                 
@@ -105,7 +105,7 @@ namespace ListUpdaterEngine
             }
             catch(Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -262,7 +262,7 @@ namespace ListUpdaterEngine
                     }
                     catch(Exception columnException)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), columnException.Message);
                     }
                 }
                 
@@ -271,7 +271,7 @@ namespace ListUpdaterEngine
             }
             catch(Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
             finally
             {
@@ -356,7 +356,7 @@ namespace ListUpdaterEngine
             {
                 isMatched = false;
                 result = value;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aku(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aku(), ex.Message);
             }
         }
         
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
             {
                 isMatched = false;
                 result = value.Trim();
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aks(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aks(), ex.Message);
             }
         }
         

@@ -133,7 +133,7 @@ namespace ListUpdaterEngine
                         }
                         else
                         {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), e.__na125081a0ea7a5c88b26f709(), u.xx());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), e.__na125081a0ea7a5c88b26f709(), u.xx());
                         }
                     }
                 }
@@ -142,7 +142,7 @@ namespace ListUpdaterEngine
                     // Any failure, such as a missing column or a null value, stops the copy at
                     // that field. Columns filled earlier keep this item's values and the rest keep
                     // the previous item's.
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), (e.__na125081a0ea7a5c88b26f709() + u.vz() + ex.Message));
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xw(), (e.__na125081a0ea7a5c88b26f709() + u.vz() + ex.Message));
                 }
             }
         }
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                     // ErrorOccurred, with its message returned to the caller.
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     message = (u.xk() + ex.Message);
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xm(), ex.Message, gg);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xm(), ex.Message, gg);
                 }
             }
             return result;
@@ -292,7 +292,7 @@ namespace ListUpdaterEngine
                 {
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     message = (u.xk() + ex.Message);
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xl(), ex.Message, gg);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xl(), ex.Message, gg);
                 }
             }
             return result;
@@ -329,7 +329,7 @@ namespace ListUpdaterEngine
                             // A failure on one field is logged and the search goes on with the
                             // next field.
                             cabField = null;
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), u.xj(), exx.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), u.xj(), exx.Message);
                         }
                     }
                 }
@@ -337,7 +337,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 cabField = null;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.xi(), ex.Message);
             }
             return cabField;
         }
@@ -415,7 +415,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 result = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.xf(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.xf(), ex.Message);
             }
             return result;
         }
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wu(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wu(), ex.Message);
             }
         }
 
@@ -622,7 +622,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wt(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wt(), ex.Message);
             }
         }
 
@@ -649,7 +649,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wr(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wr(), ex.Message);
             }
         }
 
@@ -696,7 +696,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wp(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wp(), ex.Message);
             }
         }
 
@@ -746,7 +746,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.wn(), u.wo(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.wn(), u.wo(), ex.Message);
             }
         }
 
@@ -829,12 +829,12 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), ex.Message, gb);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), ex.Message, gb);
                 }
             }
             else
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), u.wm());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.wl(), u.wm());
                 he = string.Empty;
                 hf = string.Empty;
             }
@@ -941,11 +941,11 @@ namespace ListUpdaterEngine
             {
                 // For SOAP faults the server's detail text is logged when present, because it
                 // carries the actual reason.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.wk(), ex.Message);
             }
             finally
             {
@@ -1031,7 +1031,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), e.__na125081a0ea7a5c88b26f709(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), e.__na125081a0ea7a5c88b26f709(), ex.Message);
             }
             finally
             {
@@ -1092,7 +1092,7 @@ namespace ListUpdaterEngine
                             }
                             catch (Exception exx)
                             {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), exx.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), exx.Message);
                             }
                             finally
                             {
@@ -1127,7 +1127,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.vq(), ex.Message);
             }
             finally
             {

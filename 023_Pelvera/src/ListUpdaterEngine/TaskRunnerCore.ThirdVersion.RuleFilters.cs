@@ -79,13 +79,13 @@ namespace ListUpdaterEngine
                     {
                         // Errors in building the filters are logged here so that the table set up
                         // above is kept.
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aak(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aak(), ex.Message);
                     }
                 }
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aal(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aal(), ex.Message);
             }
         }
 
@@ -148,7 +148,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aai(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aai(), ex.Message);
             }
         }
 
@@ -185,7 +185,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.aag(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.aag(), ex.Message);
             }
         }
 
@@ -219,7 +219,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.aae(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.aae(), ex.Message);
             }
         }
 
@@ -304,7 +304,7 @@ namespace ListUpdaterEngine
                                         // together.
                                         this.umLokZ = false;
                                         this.fy = this.fy + u.zv() + rule.SubRules.DisplayName + u.zw();
-                                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zv() + rule.SubRules.DisplayName + u.zw());
+                                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zv() + rule.SubRules.DisplayName + u.zw());
                                     }
                                     // The break skips the reset below, so isFound stays true only
                                     // for the field that matched.
@@ -328,14 +328,14 @@ namespace ListUpdaterEngine
                             }
                             else
                             {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zz());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.zz());
                             }
                         }
                         if (!isFound)
                         {
                             this.umLokZ = false;
                             this.fy = this.fy + u.aaa() + rule.SubRules.DisplayName + u.aab();
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.DisplayName + u.aab());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.DisplayName + u.aab());
                         }
                         // flag is assigned only in the reference branch, so its last value also
                         // applies to the rules that come after it.
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
                         {
                             this.umLokZ = false;
                             this.fy = this.fy + u.aaa() + rule.SubRules.Value + u.aac();
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.Value + u.aad());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.Value + u.aad());
                         }
                     }
                     filter.Append(rule.InternalRule + u.vz());
@@ -353,7 +353,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.zx(), ex.Message);
             }
         }
 
@@ -471,7 +471,7 @@ namespace ListUpdaterEngine
             {
                 // Any exception counts as incompatible, so the rule is reported and not built.
                 result = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ze(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ze(), ex.Message);
             }
             return result;
         }
@@ -502,7 +502,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.yw(), ex.Message);
             }
         }
 
@@ -558,14 +558,14 @@ namespace ListUpdaterEngine
                     }
                     catch (Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
                     }
                 }
                 this.rowFilter = expression;
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.yv(), ex.Message);
             }
         }
 
@@ -593,7 +593,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.yq(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.yq(), ex.Message);
                 }
             }
         }
@@ -660,7 +660,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.yp(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.yp(), ex.Message);
                 }
             }
         }
@@ -744,7 +744,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xz(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xz(), ex.Message);
                 }
             }
         }
@@ -819,7 +819,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ui(), u.xy(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ui(), u.xy(), ex.Message);
                 }
             }
         }

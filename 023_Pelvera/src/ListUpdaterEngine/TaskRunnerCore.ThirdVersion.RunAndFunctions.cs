@@ -79,7 +79,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                    u.ui(),
                    u.adb(),
                    ex.Message);
@@ -106,7 +106,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     fu = u.acw();
-                    ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                    ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                          u.ut(),
                          u.acx(),
                          u.acy());
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
                 taskErrorCount++;
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                   u.ut(),
                   u.acz(),
                   ex.Message);
@@ -178,7 +178,7 @@ namespace ListUpdaterEngine
                         }
                         catch (System.Exception ex)
                         {
-                            ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                            ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ui(),
                                u.ҝ(),
                                u.act(), listUrl, site.__n35486bd99d56c30be7b46863(), ex.Message);
@@ -205,7 +205,7 @@ namespace ListUpdaterEngine
                         catch (System.Exception ex)
                         {
                             fs = null;
-                            ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                            ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                  u.ui(),
                                  u.acu(),
                                  listUrl, site.__n35486bd99d56c30be7b46863(), ex.Message);
@@ -243,7 +243,7 @@ namespace ListUpdaterEngine
                 // SOAP faults carry the server message in Detail, which is more specific than the
                 // exception message.
                 ResultRemarks = exSoap.Detail != null ? exSoap.Detail.InnerText : exSoap.Message;
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     u.acv(),
                     u.ҝ(),
                     listUrl, ResultRemarks, exSoap.Message);
@@ -252,7 +252,7 @@ namespace ListUpdaterEngine
             catch (System.Exception ex)
             {
                 ResultRemarks = ex.Message;
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     u.acv(),
                     u.ҝ(),
                     listUrl, ex.Message);
@@ -400,7 +400,7 @@ namespace ListUpdaterEngine
 
                         catch (System.Exception ex)
                         {
-                            ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                            ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ut(),
                                u.acq(),
                                item.BYp5WZ(), fq.__na125081a0ea7a5c88b26f709(), ex.Message);
@@ -419,7 +419,7 @@ namespace ListUpdaterEngine
             catch (Exception ex)
             {
 
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     u.ut(),
                     u.acq(),
                     ex.Message);
@@ -541,7 +541,7 @@ namespace ListUpdaterEngine
                             }
                             catch (System.Exception ex)
                             {
-                                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                    u.ui(),
                                    u.aci(),
                                    u.acj() + GX4LWZ + u.vz() + ex.Message);
@@ -575,7 +575,7 @@ namespace ListUpdaterEngine
                     else
                     {
                         this.F0Iah.Rows.Add(GX4LWZ, IivfM, rowErrors);
-                        ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                        ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                             u.ui(),
                             u.aci(),
                             u.acj() + GX4LWZ + u.vz() + rowErrors
@@ -1116,7 +1116,7 @@ namespace ListUpdaterEngine
             }
             catch (System.Exception ex)
             {
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                    u.ut(),
                    u.aap(),
                    ex.Message);
@@ -1140,7 +1140,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                   u.ut(),
                   u.aan(),
                   value, ex.Message);
@@ -1191,7 +1191,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex)
             {
-                ListUpdaterEngine.LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                    u.ut(),
                    u.aam(),
                    ex.Message);

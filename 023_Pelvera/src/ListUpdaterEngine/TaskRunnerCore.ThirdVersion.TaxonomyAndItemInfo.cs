@@ -69,7 +69,7 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else if ((object)field != null) {
@@ -102,14 +102,14 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.aps(), field.GetDisplayName(), ex.Message });
                             }
                         }
                     } else {
                         error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
                 }
             } else if (fieldType == u.aky()) {
                 if (string.IsNullOrEmpty(value)) {
@@ -169,7 +169,7 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         // This runs after the write attempt and overwrites error.
@@ -213,7 +213,7 @@ namespace ListUpdaterEngine {
                                 id(listItem, field.GetInternalName(), lookupValue);
                                 id(listItem, field.GetFieldRef(), termValue);
                             } catch (System.Exception ex) {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apt(), new object[] { u.apx(), field.GetDisplayName(), ex.Message });
                             }
                         }
                         if (!string.IsNullOrEmpty(invalid)) {
@@ -225,7 +225,7 @@ namespace ListUpdaterEngine {
                         error = string.Concat(u.apu(), field.GetDisplayName(), u.ajk());
                     }
                 } catch (System.Exception ex) {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.apr(), ex.Message);
                 }
             }
             return error;
@@ -290,7 +290,7 @@ namespace ListUpdaterEngine {
                                         break;
                                     }
                                 } catch (System.Exception ex) {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { u.apl(), termText, ex.Message });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { u.apl(), termText, ex.Message });
                                 }
                             }
                         } else {
@@ -300,7 +300,7 @@ namespace ListUpdaterEngine {
                 }
             } catch (System.Exception ex) {
                 match = null;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { termText, ex.Message });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apj(), u.apk(), new object[] { termText, ex.Message });
             }
             return match;
         }
@@ -332,7 +332,7 @@ namespace ListUpdaterEngine {
                     }
                 } catch (System.Exception ex) {
                     canCreate = false;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.apf(), ex.Message });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.apf(), ex.Message });
                 }
                 if (hasInvalidChars) {
                     throw new __n9571a7e38acef1757c493517.QqkTi(termPath);
@@ -358,7 +358,7 @@ namespace ListUpdaterEngine {
                     } catch (System.Exception ex) {
                         canCreate = false;
                         failure = u.apg();
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.aph(), ex.Message });
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.aph(), ex.Message });
                     }
                 }
                 try {
@@ -367,7 +367,7 @@ namespace ListUpdaterEngine {
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), ex.Message);
                 }
             }
             if (!string.IsNullOrWhiteSpace(failure)) {
@@ -398,7 +398,7 @@ namespace ListUpdaterEngine {
                     }
                 } catch (System.Exception ex) {
                     canCreate = false;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.apf(), ex.Message });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.apf(), ex.Message });
                 }
                 if (hasInvalidChars) {
                     throw new __n9571a7e38acef1757c493517.QqkTi(termPath);
@@ -420,7 +420,7 @@ namespace ListUpdaterEngine {
                     } catch (System.Exception ex) {
                         canCreate = false;
                         failure = u.apg();
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.aph(), ex.Message });
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.aph(), ex.Message });
                     }
                 }
                 try {
@@ -429,7 +429,7 @@ namespace ListUpdaterEngine {
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), ex.Message);
                 }
             }
             if (!string.IsNullOrWhiteSpace(failure)) {
@@ -475,7 +475,7 @@ namespace ListUpdaterEngine {
                     listBaseType = source.__n44743630dc4ac83e8f128480().ToString();
                 }
             } catch (System.Exception ex) {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.apb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.apb(), ex.Message);
             }
         }
         /// <summary>
@@ -508,7 +508,7 @@ namespace ListUpdaterEngine {
                     PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(file.__n8656618e6938e81df7f94dcc());
                 }
             } catch (System.Exception error) {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
             }
         }
         /// <summary>
@@ -539,7 +539,7 @@ namespace ListUpdaterEngine {
                     PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(item.__n8656618e6938e81df7f94dcc());
                 }
             } catch (System.Exception error) {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.apa(), error.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.apa(), error.Message);
             }
         }
         /// <summary>
@@ -580,7 +580,7 @@ namespace ListUpdaterEngine {
                     ep = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(source.__n8656618e6938e81df7f94dcc());
                 }
             } catch (System.Exception error) {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.alc(), u.aoz(), error.Message);
             }
         }
         /// <summary>
@@ -600,7 +600,7 @@ namespace ListUpdaterEngine {
                     rows = new System.Data.DataRow[] { _fileMetadataTable.Rows[0] };
                 }
             } catch (System.Exception error) {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(u.ut(), u.ud(), new object[] { error.Message, key });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.ut(), u.ud(), new object[] { error.Message, key });
             }
             return rows;
         }

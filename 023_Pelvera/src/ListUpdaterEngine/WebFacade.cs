@@ -301,7 +301,7 @@ namespace ListUpdaterEngine
                 catch (Exception einsp)
                 {
                     // A failure here is logged and the remaining reset steps still run.
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - UpdateColumnsTable(OverrideApprovalStatusComments).", "Metadata Update", "Override approval status and comments failed.", einsp.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - UpdateColumnsTable(OverrideApprovalStatusComments).", "Metadata Update", "Override approval status and comments failed.", einsp.Message);
                 }
 
                 // Check for Metadata - Column Mapping - (Content Approval Status From) having ResetToApprove
@@ -437,7 +437,7 @@ namespace ListUpdaterEngine
             catch (Exception _ex)
             {
                 // Any failure stops the scan; the lines and flags already set are kept.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - ConflictingColumnsList.", "Metadata Update", "Conflicting columns check failed.", _ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - ConflictingColumnsList.", "Metadata Update", "Conflicting columns check failed.", _ex.Message);
             }
         }
 
@@ -455,7 +455,7 @@ namespace ListUpdaterEngine
             catch (Exception ex1)
             {
                 boolVal = true;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKit - UsedByOtherConColumn().", "DocKit Analysis", ex1.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKit - UsedByOtherConColumn().", "DocKit Analysis", ex1.Message);
             }
 
             return boolVal;
@@ -493,7 +493,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception einsp)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere()", "OriginalItemName Column", einsp.Message, filePath);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere()", "OriginalItemName Column", einsp.Message, filePath);
             }
             finally
             {
@@ -529,7 +529,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception einsp)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere1()", "OriginalItemName Column", einsp.Message, filePath);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - GetRowListWhere1()", "OriginalItemName Column", einsp.Message, filePath);
             }
             finally
             {
@@ -846,7 +846,7 @@ namespace ListUpdaterEngine
             {
                 _strErrMsg = ex.Message;
                 boolVal = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - SetUpdatedMetadata.", "Metadata Update", ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - SetUpdatedMetadata.", "Metadata Update", ex.Message);
             }
             finally
             {
@@ -951,7 +951,7 @@ namespace ListUpdaterEngine
                 }
                 catch (Exception einsp)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", "Loading list item form failed.", einsp.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", "Loading list item form failed.", einsp.Message);
                 }
 
                 _retValue = colItem.SaveMetadata();
@@ -977,7 +977,7 @@ namespace ListUpdaterEngine
                     }
                     catch (Exception einsp)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Rollback failed.", einsp.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Rollback failed.", einsp.Message);
                     }
 
                     _resultCode = -800;
@@ -998,7 +998,7 @@ namespace ListUpdaterEngine
                     }
                     catch (Exception einsp)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Updating user info failed.", einsp.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy - rollback failed. ", "Metadata Update", "Updating user info failed.", einsp.Message);
                     }
 
                     _exceptionMessage = "";
@@ -1189,7 +1189,7 @@ namespace ListUpdaterEngine
                         catch (Exception _ex)
                         {
                             // A bad title is logged and the loop moves on to the next one.
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - ", _ex.Message
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - ", _ex.Message
                             , _versionHistoryMessageTitle);
                         }
                     }
@@ -1215,7 +1215,7 @@ namespace ListUpdaterEngine
                         }
                         catch (Exception _ex)
                         {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - All visible version enabled fields included", _ex.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", "Exception - Invalid version enabled column title - All visible version enabled fields included", _ex.Message);
                         }
                     }
                 }
@@ -1226,7 +1226,7 @@ namespace ListUpdaterEngine
                 // "Version history message added."
                 _sbLog.AppendLine(_ex.Message + Environment.NewLine);
 
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", _ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - WriteLogMessage.", "Version History Message", _ex.Message);
             }
             finally
             {
@@ -1270,7 +1270,7 @@ namespace ListUpdaterEngine
             {
                 _strErrMsg = _ex.Message;
                 _retValue = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", _ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - PrepareUpdateWorkingCopy.", "Metadata Update", _ex.Message);
             }
             finally
             {
@@ -1380,7 +1380,7 @@ namespace ListUpdaterEngine
             }
             catch (Exception ex1)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("DocKIT - ValidateMetadataRule.", "Metadata validation", ex1.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("DocKIT - ValidateMetadataRule.", "Metadata validation", ex1.Message);
             }
             return false;
         }

@@ -175,7 +175,7 @@ Namespace GroupAccess
                     Me.n_RoleBindings = Me.GetRoleBindings(Me.z_LoginName)
                 End If
             Catch ex As Exception
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
             End Try
         End Sub
 
@@ -218,7 +218,7 @@ Namespace GroupAccess
                     End If
                 Catch ex As Exception
                     message = k.ij.fif() & Me.a_SP_Context.hzy & k.ij.μ()
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), message, groupLogin, ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), message, groupLogin, ex.Message)
                 Finally
                     ' Runs on every path, so the proxy is disposed even when the call or the
                     ' parsing fails.
@@ -229,7 +229,7 @@ Namespace GroupAccess
                 End Try
                 Return Me.b_UserEntries
             Catch ex As Exception
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gqe(), ex.Message)
             End Try
         End Function
 
@@ -265,7 +265,7 @@ Namespace GroupAccess
                             Next
                             Exit For
                         Catch ex As Exception
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_LoginName)
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_LoginName)
                         End Try
                     Next
                     Return Me.n_RoleBindings
@@ -298,7 +298,7 @@ Namespace GroupAccess
                         End If
                     Catch ex As Exception
                         message = k.ij.gqd() & groupLogin & k.ij.μ()
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), message, ex.Message)
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), message, ex.Message)
                     Finally
                         ' Runs on every path, so the proxy is disposed even when the call or the
                         ' parsing fails.
@@ -309,7 +309,7 @@ Namespace GroupAccess
                     End Try
                     Return Me.n_RoleBindings
                 Catch ex As Exception
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpw(), ex.Message)
                 End Try
             End If
         End Function
@@ -472,7 +472,7 @@ Namespace GroupAccess
                     Me.n_RoleBindings = Me.GetRoleBindings(Me.z_GroupName)
                 End If
             Catch ex As Exception
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpx(), k.ij.gpy(), ex.Message)
             End Try
         End Sub
 
@@ -503,7 +503,7 @@ Namespace GroupAccess
                             Next
                             Exit For
                         Catch ex As Exception
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_GroupName)
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gpu(), ex.Message, Me.z_GroupName)
                         End Try
                     Next
                     Return Me.n_RoleBindings
@@ -546,7 +546,7 @@ Namespace GroupAccess
                         End If
                     Catch ex As Exception
                         message = k.ij.gpv() & userLogin & k.ij.μ()
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), message, ex.Message)
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), message, ex.Message)
                     Finally
                         If Not service Is Nothing Then
                             service.Dispose()
@@ -555,7 +555,7 @@ Namespace GroupAccess
                     End Try
                     Return Me.n_RoleBindings
                 Catch ex As Exception
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gpw(), ex.Message)
                 End Try
             End If
 
@@ -692,7 +692,7 @@ Namespace GroupAccess
                                 End If
                             Catch ex As Exception
                                 message = k.ij.gpp() & role.hqd & k.ij.gpq() & principal.AccountName & k.ij.μ()
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
                             End Try
                         Next
                     End If
@@ -701,7 +701,7 @@ Namespace GroupAccess
                     Exit Sub
                 Catch ex As Exception
                     message = k.ij.gpt() & userLogin & k.ij.μ()
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpr(), k.ij.gps(), message, ex.Message)
                     Exit Sub
                 Finally
                     If Not service Is Nothing Then
@@ -710,7 +710,7 @@ Namespace GroupAccess
                     End If
                 End Try
             Catch ex As Exception
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gps(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpl(), k.ij.gps(), ex.Message)
             End Try
         End Sub
 
@@ -745,7 +745,7 @@ Namespace GroupAccess
                     removed = True
                 Catch ex As Exception
                     message = k.ij.gpf() & userLogin & k.ij.μ()
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), message, ex.Message)
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), message, ex.Message)
                 Finally
                     If Not service Is Nothing Then
                         service.Dispose()
@@ -753,7 +753,7 @@ Namespace GroupAccess
                     End If
                 End Try
             Catch ex As Exception
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), ex.Message)
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(k.ij.gpn(), k.ij.gpo(), ex.Message)
             End Try
             Return removed
         End Function

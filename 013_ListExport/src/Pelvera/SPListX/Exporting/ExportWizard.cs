@@ -92,7 +92,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // A failure is only logged and never rethrown. The caller then carries on with
                 // whatever fields were assigned before the exception.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ν(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ν(),
                                   b.ar.π(),
                                   listMetadataCollectionError.Message);
             }
@@ -155,7 +155,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception listItemsCollectionError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ν(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ν(),
                                   b.ar.ο(),
                                   listItemsCollectionError.Message);
             }
@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception siteCollectionError)
             {
-               LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ν(),
+               LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ν(),
                                  b.ar.ξ(),
                                  siteCollectionError.Message);
             }
@@ -300,7 +300,7 @@ namespace Pelvera.SPListX.Exporting
                 errorDetails = searchServiceError.Message;
                 errorCode = -500;
                 searchStatusMessage = b.ar.κ();
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.λ(),
                                   searchServiceError.Message);
             }
@@ -335,7 +335,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception fastSearchError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.η(),
                                   fastSearchError.Message);
             }
@@ -379,7 +379,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception whileConstructingNativeQueryError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.ζ(),
                                   whileConstructingNativeQueryError.Message);
             }
@@ -498,7 +498,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception whileConstructingQueryError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.ε(),
                                   whileConstructingQueryError.Message);
             }
@@ -534,7 +534,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception searchScopeError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.Ψ(),
                                   searchScopeError.Message);
             }
@@ -601,7 +601,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception metadataPropertiesCollectionError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
                                   b.ar.Υ(),
                                   metadataPropertiesCollectionError.Message);
             }
@@ -694,7 +694,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception searchResultTypeError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Ξ(),
                                   b.ar.Ο(),
                                   searchResultTypeError.Message);
             }
@@ -823,7 +823,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception searchResultsError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.Λ(),
                                   b.ar.Μ(),
                                   searchResultsError.Message);
             }
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
                 }
             } catch (System.Exception managedPropertyTypeError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.Α(),
                                   managedPropertyTypeError.Message);
             }
@@ -916,7 +916,7 @@ namespace Pelvera.SPListX.Exporting
                 taskLogWriter.Flush();
             } catch (System.Exception fileLogError)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(),
                                   b.ar.vm(),
                                   fileLogError.Message);
             }

@@ -166,7 +166,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adw(), "PrepareExport", ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.adw(), "PrepareExport", ex.Message);
                 }
 
                 return result;
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting {
                 catch (Exception ex)
                 {
                     result = false;
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adw(), "Cannot Export File.", ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.adw(), "Cannot Export File.", ex.Message);
                 }
 
                 return result;
@@ -302,7 +302,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.adu(), "Tagname", ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.adu(), "Tagname", ex.Message);
                 }
 
                 return result;
@@ -336,7 +336,7 @@ namespace Pelvera.SPListX.Exporting {
                     this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.ResultRemarks = bg.adr();
                     this.owner.kx = bg.acy();
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ads(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ads(), ex.Message);
                 }
             }
 
@@ -365,7 +365,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adq(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adq(), ex.Message);
                 }
             }
 
@@ -520,7 +520,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adp(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adp(), ex.Message);
                 }
 
                 return this.packagePath;
@@ -558,7 +558,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ado(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ado(), ex.Message);
                 }
 
                 return this.packagePath;
@@ -618,7 +618,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     catch (Exception ex)
                     {
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adn(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adn(), ex.Message);
                     }
                 }
                 finally
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting {
                     result = false;
                     this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "File(s) Cannot Export";
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adi(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adi(), ex.Message);
                 }
 
                 return result;
@@ -827,7 +827,7 @@ namespace Pelvera.SPListX.Exporting {
                     result = false;
                     this.owner.ResultNumber = F7qcWOmI.Error;
                     this.owner.kx = "Attachment(s) Cannot Export";
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adc(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.adc(), ex.Message);
                 }
 
                 return result;
@@ -961,7 +961,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.acu(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.acu(), ex.Message);
                 }
 
                 return tagToReplace;
@@ -993,7 +993,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.aci(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.aci(), ex.Message);
                 }
 
                 return createNewPackage;
@@ -1013,7 +1013,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ach(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.acg(), bg.ach(), ex.Message);
                 }
 
                 return returnValue;
@@ -1095,7 +1095,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.ace(), bg.acf(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.ace(), bg.acf(), ex.Message);
                 }
 
                 return tagToReplace;

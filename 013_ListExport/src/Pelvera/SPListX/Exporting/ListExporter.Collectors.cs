@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -244,7 +244,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -351,7 +351,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.ve());
+                            ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.ve());
                         }
                     }
                     catch (Exception ex)
@@ -363,7 +363,7 @@ namespace Pelvera.SPListX.Exporting
                         mj.ec = b.ar.vf();
                         mj.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
                     }
                     finally
                     {
@@ -384,12 +384,12 @@ namespace Pelvera.SPListX.Exporting
                     // Writes a progress entry every 100 on mj.handledItemCount; a count of 0 also matches.
                     if (mj.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vg(), ex.Message);                    
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.vg(), ex.Message);                    
                 }
                                              
             }
@@ -546,7 +546,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -591,7 +591,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -707,7 +707,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Logged when the folder data is null or its check returns false;
                             // nothing is exported for it.
-                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), b.ar.azb());
+                            ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), b.ar.azb());
                         }
                     }
                     catch (Exception ex)
@@ -717,7 +717,7 @@ namespace Pelvera.SPListX.Exporting
                         mr.ec = b.ar.bas();
                         mr.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
                     }
                     finally
                     {
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.azc(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.azc(), ex.Message);
                 }
             }
 
@@ -813,7 +813,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ayz(), b.ar.wa(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ayz(), b.ar.wa(), ex.Message);
                 }                                                                                
             }
             
@@ -1011,7 +1011,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
                 }
 
                 return returnNode;
@@ -1056,7 +1056,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
                 }
 
                 return CAMLQueryText;
@@ -1152,7 +1152,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.ayx());
+                            ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.ayx());
                         }
                     }
                     catch (Exception ex)
@@ -1162,7 +1162,7 @@ namespace Pelvera.SPListX.Exporting
                         ne.ec = b.ar.afn();
                         ne.ResultRemarks = ex.Message;
 
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
                     }
                     finally
                     {
@@ -1181,12 +1181,12 @@ namespace Pelvera.SPListX.Exporting
                     // Writes a progress entry every 100 on ne.handledItemCount, including at 0.
                     if (ne.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.handledItemCount.ToString());
                     }
                 }
                 catch (Exception ex)
                 {
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayy(), ex.Message);                    
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ayy(), ex.Message);                    
                 }
                                              
             }

@@ -335,13 +335,13 @@ namespace Pelvera.SPListX.Exporting
                                                     ResultNumber = -7;
                                                     ResultRemarks = bg.ayo();
                                                     kx = bg.adh();
-                                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
+                                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
                                                     return;
                                                 }
                                             }
                                             catch (System.Exception ex)
                                             {
-                                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), ex.Message);
+                                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayp(), ex.Message);
                                             }
                                             finally
                                             {
@@ -500,7 +500,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayq(), ex.Message);
+                                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayq(), ex.Message);
                                         }
                                         
                                     }
@@ -552,7 +552,7 @@ namespace Pelvera.SPListX.Exporting
                             ResultNumber = -7;
                             ResultRemarks = ex.Message;
                             kx = bg.adh();
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
                         }
                     }
                     finally
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
                     ResultNumber = -7;
                     ResultRemarks = ex.Message;
                     kx = bg.adh();
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ays(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ays(), ex.Message);
                 }
                 finally
                 {
@@ -794,7 +794,7 @@ namespace Pelvera.SPListX.Exporting
                                         }
                                         catch (System.Exception ex)
                                         {
-                                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.axz(), ex.Message);
+                                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.axz(), ex.Message);
                                         }
                                         finally
                                         {
@@ -952,7 +952,7 @@ namespace Pelvera.SPListX.Exporting
                         // documents.
                         ResultNumber = -700;
                         ResultRemarks = ex.Message;
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ayh(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.ayh(), ex.Message);
                     }
                     finally
                     {
@@ -1157,7 +1157,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A failure on one attachment is logged and the loop moves on to
                                 // the rest.
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
                             }
                             finally
                             {
@@ -1192,7 +1192,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.axx(), ex.Message);
                 }
                 finally
                 {

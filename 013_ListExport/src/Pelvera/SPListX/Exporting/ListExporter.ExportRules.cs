@@ -143,7 +143,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ө(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ө(), ex.Message);
             }
         }
         /// <summary>
@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.һ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.һ(), ex.Message);
             }
             return expandedRules;
         }
@@ -307,7 +307,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ҳ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ҳ(), ex.Message);
                 return DateTime.MinValue;
             }
             return boundaryDate;
@@ -404,7 +404,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.Ҳ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.Ҳ(), ex.Message);
             }
             return settingsDate;
         }
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.Ұ(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.Ұ(), ex.Message);
             }
 
             return value;
@@ -533,13 +533,13 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception e)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Ү(), e.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Ү(), e.Message);
                     }
                 }
             }
             catch (Exception e)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ү(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ү(), e.Message);
             }
         }
         /// <summary>
@@ -689,7 +689,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
             }
         }
         /// <summary>
@@ -838,7 +838,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
             }
         }
         /// <summary>
@@ -985,7 +985,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ң(), e.Message);
             }
         }
         /// <summary>
@@ -1051,7 +1051,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception e)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ћ(), e.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ћ(), e.Message);
             }
         }
         #endregion

@@ -168,7 +168,7 @@ namespace Pelvera.SPListX.Exporting
                                 // caller skip to the next item.
                                 if (parentItem != null && parentItem.__n7833a596e91f83b1fc5ecb62() && !exportFileOnly)
                                 {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                         bg.aox(),
                                         bg.ә(), String.Format(bg.aoy(), parentItem.BYp5WZ()));
                                     return false;
@@ -236,7 +236,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (System.Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                             bg.apf(), bg.apg(), ex.Message);
                     }
 
@@ -249,7 +249,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                         bg.aen(), bg.aph(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
                 }
             }
@@ -294,7 +294,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                         bg.aen(), bg.api(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
 
                 }

@@ -74,7 +74,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// Failures are only logged. The partly replaced name is still returned, so some
 				// placeholders may stay unreplaced in it.
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.akx(), ex.Message);
 			}
 
@@ -153,7 +153,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bbe(), ex.Message);
 			}
 
@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting
 				// and message, so the caller can see it.
 				ResultNumber = -700;
 				ResultRemarks = ex.Message;
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bbd(), ex.Message);
 			}
 
@@ -230,7 +230,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.bba(), ex.Message);
 			}
 
@@ -262,7 +262,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.baz(), ex.Message);
 			}
 
@@ -331,7 +331,7 @@ namespace Pelvera.SPListX.Exporting
 							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
-							LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { sourceEx.Message, fileURL });
 						}
 					}
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
 							ResultRemarks = be.bad();
 							ef = be.aiz();
 							writeSuccessful = false;
-							LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.baf(), sourceEx.Message, fileURL });
 						}
 					}
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							writeSuccessful = false;
 							exportFailed = true;
-							LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.bah(), contentExp.Message, fileURL });
 
 							#region Incomplete File Content Handling
@@ -467,7 +467,7 @@ namespace Pelvera.SPListX.Exporting
 								writeSuccessful = false;
 								exportFailed = true;
 
-								LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+								LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ajd(), be.bae(), new object[] { be.baj(), ex.Message, fileURL });
 							}
 							#endregion
@@ -481,7 +481,7 @@ namespace Pelvera.SPListX.Exporting
 						ef = be.aiz();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bal(), fileName, argEx.Message);
-						LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.bam(), strLogPath);
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.bam(), strLogPath);
 					}
 					catch (System.IO.PathTooLongException ptooLongEx)
 					{
@@ -491,7 +491,7 @@ namespace Pelvera.SPListX.Exporting
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.bao(), fileName, ptooLongEx.Message);
-						LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.UnauthorizedAccessException accessEx)
@@ -513,7 +513,7 @@ namespace Pelvera.SPListX.Exporting
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.baq(), fileName, hResult, accessEx.Message);
-						LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.IO.IOException ioEx)
@@ -525,7 +525,7 @@ namespace Pelvera.SPListX.Exporting
 						writeSuccessful = false;
 						ef = be.aiz();
 						string strLogPath = string.Format(be.bas(), fileName, hResult, ioEx.Message);
-						LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					catch (System.OutOfMemoryException memEx)
@@ -534,7 +534,7 @@ namespace Pelvera.SPListX.Exporting
 						ResultRemarks = be.bat();
 						writeSuccessful = false;
 						string strLogPath = string.Format(be.bau(), fileName, memEx.Message);
-						LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 						ef = be.aiz();
 					}
@@ -545,7 +545,7 @@ namespace Pelvera.SPListX.Exporting
 						string strLogPath = string.Format(be.baw(), fileName, ex.Message);
 						ef = be.aiz();
 						writeSuccessful = false;
-						LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+						LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 								be.ajd(), be.bae(), strLogPath);
 					}
 					finally
@@ -601,7 +601,7 @@ namespace Pelvera.SPListX.Exporting
 				ResultRemarks = be.bav();
 				ef = be.aiz();
 				writeSuccessful = false;
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.ajd(), be.bae(), new object[] { contentReadEx.Message, fileURL });
 			}
 			finally
@@ -711,7 +711,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.ags(), be.bac(), new object[] { fileName, ex.Message });
 			}
 		}
@@ -764,13 +764,13 @@ namespace Pelvera.SPListX.Exporting
 				catch (ApplicationException appEx)
 				{
 					bnj = appEx.Message;
-					LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+					LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 							be.azd(), be.bab(), appEx.Message);
 				}
 				catch (Exception ex)
 				{
 					bnj = ex.Message;
-					LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+					LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 							be.azd(), be.bab(), ex.Message);
 				}
 			}
@@ -809,7 +809,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azx(), ex.Message);
 			}
 			finally
@@ -847,7 +847,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azv(), ex.Message);
 			}
 			finally
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azu(), ex.Message);
 			}
 			finally
@@ -930,7 +930,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception dataEx)
 						{
 							error.AppendFormat(be.azp(), enmDCol.BYp5WZ(), dataEx.Message);
-							LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ags(), be.azq(), new object[] { enmDCol.BYp5WZ(), dispName, dataColumn.eHtMe, dataEx.Message });
 						}
 						finally
@@ -1001,7 +1001,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception eventEx)
 						{
 							error.AppendFormat(be.azp(), enmDCol.BYp5WZ(), eventEx.Message);
-							LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+							LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 									be.ags(), be.azq(), new object[] { enmDCol.BYp5WZ(), dispName, dataColumn.eHtMe, eventEx.Message });
 						}
 						finally
@@ -1018,7 +1018,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.ags(), be.azq(), ex.Message);
 			}
 			finally
@@ -1166,7 +1166,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+				LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
 						be.akj(), be.azo(), ex.Message);
 			}
 		}

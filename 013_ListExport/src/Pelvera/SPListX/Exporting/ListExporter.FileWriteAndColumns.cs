@@ -55,7 +55,7 @@ namespace Pelvera.SPListX.Exporting
                             ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
                         }
                     }
                     else if (typeof(__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
@@ -82,7 +82,7 @@ namespace Pelvera.SPListX.Exporting
                             ResultRemarks = b.ar.acv();
                             eo = b.ar.acw();
                             isSaved = false;
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.acy(), ex.Message, sourceUrl });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.acy(), ex.Message, sourceUrl });
                         }
                     }
                     else
@@ -136,7 +136,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             isSaved = false;
                             deleteOnFailure = true;
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.adb(), ex.Message, sourceUrl });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.adb(), ex.Message, sourceUrl });
                             try
                             {
                                 // Falls back to the second protocol only if the first attempt
@@ -172,7 +172,7 @@ namespace Pelvera.SPListX.Exporting
                                 eo = b.ar.acw();
                                 isSaved = false;
                                 deleteOnFailure = true;
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.ade(), retryEx.Message, sourceUrl });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { b.ar.ade(), retryEx.Message, sourceUrl });
                             }
                         }
                     }
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
                         eo = b.ar.acw();
                         isSaved = false;
                         string message = string.Format(b.ar.adg(), new object[] { targetPath, ex.Message });
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.adh(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.adh(), message);
                     }
                     catch (System.IO.PathTooLongException ex)
                     {
@@ -196,7 +196,7 @@ namespace Pelvera.SPListX.Exporting
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adj(), new object[] { targetPath, ex.Message });
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (System.UnauthorizedAccessException ex)
                     {
@@ -219,7 +219,7 @@ namespace Pelvera.SPListX.Exporting
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adl(), new object[] { targetPath, hResult, ex.Message });
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (System.IO.IOException ex)
                     {
@@ -232,7 +232,7 @@ namespace Pelvera.SPListX.Exporting
                         isSaved = false;
                         eo = b.ar.acw();
                         string message = string.Format(b.ar.adn(), new object[] { targetPath, hResult, ex.Message });
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     catch (OutOfMemoryException ex)
                     {
@@ -240,7 +240,7 @@ namespace Pelvera.SPListX.Exporting
                         ResultRemarks = b.ar.ado();
                         isSaved = false;
                         string message = string.Format(b.ar.adp(), new object[] { targetPath, ex.Message });
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                         eo = b.ar.acw();
                     }
                     catch (System.Exception ex)
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                         string message = string.Format(b.ar.adr(), new object[] { targetPath, ex.Message });
                         eo = b.ar.acw();
                         isSaved = false;
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), message);
                     }
                     finally
                     {
@@ -304,7 +304,7 @@ namespace Pelvera.SPListX.Exporting
                 ResultRemarks = b.ar.adq();
                 eo = b.ar.acw();
                 isSaved = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
             }
             finally
             {
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.act(), new object[] { targetPath, ex.Message });
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.act(), new object[] { targetPath, ex.Message });
             }
         }
 
@@ -460,12 +460,12 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.ApplicationException ex)
                 {
                     azw = ex.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
                 }
                 catch (System.Exception ex)
                 {
                     azw = ex.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.acs(), ex.Message);
                 }
             }
         }
@@ -501,7 +501,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ack(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.ack(), ex.Message);
             }
             finally
             {
@@ -538,7 +538,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.aci(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.aci(), ex.Message);
             }
             finally
             {
@@ -571,7 +571,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.acf(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.ұ(), b.ar.acf(), ex.Message);
             }
             finally
             {
@@ -619,7 +619,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             errors.AppendFormat(b.ar.aca(), column.BYp5WZ(), ex.Message);
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
                         }
                         finally
                         {
@@ -689,7 +689,7 @@ namespace Pelvera.SPListX.Exporting
                         catch (System.Exception ex)
                         {
                             errors.AppendFormat(b.ar.aca(), column.BYp5WZ(), ex.Message);
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), new object[] { column.BYp5WZ(), fieldKey, field.eHtMe, ex.Message });
                         }
                         finally
                         {
@@ -706,7 +706,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.acb(), ex.Message);
             }
             finally
             {
@@ -853,7 +853,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 catch (System.Exception ex)
                                 {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abu(), ex.Message);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abu(), ex.Message);
                                 }
                             }
                             // dr holds the current column name for error reporting, so it is
@@ -882,12 +882,12 @@ namespace Pelvera.SPListX.Exporting
                 {
                     ResultNumber = -1;
                     ec = b.ar.abw();
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abx(), ex);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.abt(), b.ar.abx(), ex);
                 }
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.aby(), b.ar.abx(), ex);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.aby(), b.ar.abx(), ex);
             }
             finally
             {
@@ -916,7 +916,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abl(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abl(), ex.Message);
             }
         }
 
@@ -936,7 +936,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abk(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abk(), ex.Message);
             }
         }
 
@@ -977,7 +977,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.abj(), ex.Message);
             }
         }
     }

@@ -189,7 +189,7 @@ namespace Pelvera.SPListX.Exporting
                             // ib grows with each mismatched rule. A later missing column
                             // overwrites ib.
                             this.ib = this.ib + b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є();
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
                             break;
                         }
                         // Collects the names of every rule whose column was not found. ib and eo
@@ -212,7 +212,7 @@ namespace Pelvera.SPListX.Exporting
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
                                 this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
                             }
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }
                     }
                     // Every rule is appended, including rules without SubRules and rules that
@@ -227,7 +227,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // Any failure is only logged. The method returns normally, leaving hv and the rule
                 // objects partly updated.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
             }
         }
 
@@ -384,7 +384,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             this.umLokZ = false;
                             this.ib = this.ib + b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є();
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), b.ar.ѓ() + rules.SubRules.DisplayName + b.ar.є());
                             break;
                         }
                         if (!fieldFound)
@@ -403,7 +403,7 @@ namespace Pelvera.SPListX.Exporting
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
                                 this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
                             }
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }
                     }
                     builder.Append(rules.InternalRule + b.ar.Π());
@@ -413,7 +413,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exception)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ѕ(), exception.Message);
             }
         }
 
@@ -494,7 +494,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception exception)
             {
                 isMatch = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ж(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ж(), exception.Message);
             }
             return isMatch;
         }
@@ -631,7 +631,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception exception)
             {
                 // Failures are only logged, so hz may hold a partly substituted filter.
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.в(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.в(), exception.Message);
             }
         }
 
@@ -734,7 +734,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exception)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.а(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.а(), exception.Message);
             }
         }
 
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exception)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Я(), exception.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.Я(), exception.Message);
             }
         }
     }

@@ -95,7 +95,7 @@ namespace Pelvera.SPListX.Exporting {
                             index++;
                         }
                     } catch (System.Exception timestampError) {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqc(), timestampError.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqc(), timestampError.Message);
                     }
                     remaining = 0;
                     processed = 0;
@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting {
                             ExportFolderItem(entry.Value, entry.Key, entry.Value.__na125081a0ea7a5c88b26f709(), listId);
                             jq.Add(entry.Key);
                         } catch (System.Exception error) {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), error.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), error.Message);
                         }
                     }
                 } else if (!jq.Contains(folderPath)) {
@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting {
                             ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.__na125081a0ea7a5c88b26f709(), listId);
                             jq.Add(pendingEntry.Key);
                         } catch (System.Exception pendingError) {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
                         }
                     }
                 }
@@ -252,7 +252,7 @@ namespace Pelvera.SPListX.Exporting {
                         } catch (System.Exception ex) {
                             succeeded = false;
                             errorMessage = ex.Message;
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
                         }
                     } finally {
                         // The status text has a set priority. A folder created here picks by item
@@ -327,7 +327,7 @@ namespace Pelvera.SPListX.Exporting {
                     ls = 0d;
                 }
             } catch (System.Exception ex) {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.aqb(), ex.Message);
             }
             return succeeded;
         }
@@ -387,7 +387,7 @@ namespace Pelvera.SPListX.Exporting {
                 } catch (System.Exception ex) {
                     succeeded = false;
                     errorMessage = ex.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.apf(), bg.apg(), errorMessage);
                 }
             } finally {
                 if (succeeded) {
@@ -557,7 +557,7 @@ namespace Pelvera.SPListX.Exporting {
                         itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
                         hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
                     }
                 } finally {
                     // Filter state is cleared after every request so it cannot leak into the next
@@ -599,9 +599,9 @@ namespace Pelvera.SPListX.Exporting {
                             rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                             hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         }
                     } finally {
                         rootItemRequest = null;
@@ -649,9 +649,9 @@ namespace Pelvera.SPListX.Exporting {
                         folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     } catch (System.Exception ex) {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     }
                 } finally {
                     folderRequest = null;

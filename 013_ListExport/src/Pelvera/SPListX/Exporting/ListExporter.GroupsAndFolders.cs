@@ -109,7 +109,7 @@ namespace Pelvera.SPListX.Exporting
                                 catch (Exception ex)
                                 {
                                     membersWritten = false;
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                                 }
                             }
                         }
@@ -148,7 +148,7 @@ namespace Pelvera.SPListX.Exporting
                             catch (Exception ex)
                             {
                                 ha.Add(groupName);
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                             }
                         }
                     }
@@ -159,7 +159,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
                 }
             }
             finally
@@ -192,7 +192,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     hasSubFolders = folderCount > 0;
                     hasItems = itemCount > 0;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.__na125081a0ea7a5c88b26f709(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.__na125081a0ea7a5c88b26f709(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
                     properties = null;
                 }
             }
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 hasItems = true;
                 hasSubFolders = true;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.xb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.xb(), ex.Message);
             }
         }
 
@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         success = false;
                                         errorMessage = ex.Message;
-                                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
                                     }
                                     finally
                                     {
@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 if (listItem != null && listItem.__n7833a596e91f83b1fc5ecb62() && !exportItemFolder)
                                 {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
                                     return false;
                                 }
                                 try
@@ -493,7 +493,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     success = false;
                                     errorMessage = ex.Message;
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
                                 }
                                 finally
                                 {
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception ex)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vt(), b.ar.vu(), ex.Message);
                     }
                     finally
                     {
@@ -601,7 +601,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 wknLd(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wl(), clImz);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wl(), clImz);
                             }
                             try
                             {
@@ -612,7 +612,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 catch (Exception ex)
                                 {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wm(), ex.Message);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wm(), ex.Message);
                                 }
                             }
                             finally
@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 wknLd(fz.ItemMetadataRules, hw);
                                 hy = !string.IsNullOrEmpty(clImz);
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wp(), clImz);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wp(), clImz);
                             }
                             try
                             {
@@ -651,11 +651,11 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                             }
                             finally
@@ -685,7 +685,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             wknLd(fz.FolderMetadataRules, hv);
                             hx = !string.IsNullOrEmpty(clImz);
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog("", b.ar.wt(), clImz);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog("", b.ar.wt(), clImz);
                         }
                         try
                         {
@@ -696,11 +696,11 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                         }
                         finally
@@ -716,7 +716,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             finally
@@ -733,7 +733,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             return true;

@@ -74,12 +74,12 @@ namespace Pelvera.SPListX.Exporting
 					// An initialization failure is kept in bqt rather than thrown, so the export
 					// goes on with whichever handles were created.
 					bqt = e.Message;
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), e.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), e.Message);
 				}
 				catch (Exception ex)
 				{
 					bqt = ex.Message;
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), ex.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.awo(), ex.Message);
 				}
 			}
 		}
@@ -113,7 +113,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awk(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awk(), ex.Message);
 				return result;
 			}
 			finally
@@ -162,7 +162,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awj(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awj(), ex.Message);
 			}
 			finally
 			{
@@ -207,7 +207,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awi(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awi(), ex.Message);
 			}
 			finally
 			{
@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awh(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awh(), ex.Message);
 				return result;
 			}
 			finally
@@ -272,7 +272,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.awg(), ex.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.awg(), ex.Message);
 				return result;
 			}
 			finally
@@ -310,7 +310,7 @@ namespace Pelvera.SPListX.Exporting
 						catch (Exception ex)
 						{
 							stringBuilder.AppendFormat(bg.avy(), item.BYp5WZ(), ex.Message);
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex.Message);
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex.Message);
 						}
 						column.wu = obj;
 						if (obj != null && (column.fPbqP == bg.alj() || column.fPbqP == bg.aaj()))
@@ -343,7 +343,7 @@ namespace Pelvera.SPListX.Exporting
 										// and the failure is recorded for the item.
 										dateTime = DateTime.Now;
 										stringBuilder.AppendFormat(bg.avy(), item.BYp5WZ(), ex2.Message);
-										__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awa(), item.BYp5WZ(), text, ex2.Message);
+										ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awa(), item.BYp5WZ(), text, ex2.Message);
 									}
 									// Date-only values are written with the site culture's short
 									// date pattern and no time part. For example, under en-US a
@@ -414,14 +414,14 @@ namespace Pelvera.SPListX.Exporting
 								}
 								catch (Exception ex3)
 								{
-									__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awe(), item.BYp5WZ(), text, ex3.Message);
+									ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.awe(), item.BYp5WZ(), text, ex3.Message);
 								}
 							}
 						}
 						catch (Exception ex4)
 						{
 							stringBuilder.AppendFormat(bg.avy(), item.BYp5WZ(), ex4.Message);
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex4.Message);
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), item.BYp5WZ(), text, column.eHtMe, ex4.Message);
 						}
 						finally
 						{
@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex5)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), ex5.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.avz(), ex5.Message);
 			}
 			finally
 			{
@@ -571,7 +571,7 @@ namespace Pelvera.SPListX.Exporting
 								}
 								catch (Exception ex)
 								{
-									__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.avt(), ex.Message);
+									ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.avt(), ex.Message);
 								}
 							}
 						}
@@ -585,7 +585,7 @@ namespace Pelvera.SPListX.Exporting
 						try
 						{
 							string text3 = string.Empty;
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avv(), field.GetDisplayName());
 							text3 = field.rQfWqZ(listItem as __n5b65c8d2f999be42dfda165b);
 							// For list rows (IsList), rich text is HTML-decoded before writing.
 							// Document rows keep the text as stored.
@@ -597,7 +597,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						catch (Exception ex3)
 						{
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avw(), ex3.Message);
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avu(), bg.avw(), ex3.Message);
 							if (MetadataFileWriter.IsList)
 							{
 								MetadataFileWriter.ButXn(HttpUtility.HtmlDecode(column.wu.ToString()));
@@ -624,7 +624,7 @@ namespace Pelvera.SPListX.Exporting
 			}
 			catch (Exception ex4)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.avx(), ex4.Message);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.avx(), ex4.Message);
 			}
 		}
 		private double WriteItem(SiteList context, Hashtable fieldValues, Hashtable properties, string fileUrl, string filePath, Guid guid, bool useFieldValues, __n9d3725be7786878e408922eb item)
@@ -746,7 +746,7 @@ namespace Pelvera.SPListX.Exporting
 								}
 								catch (Exception ex)
 								{
-									__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avg(), ex.Message);
+									ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avg(), ex.Message);
 								}
 							}
 							km = "";
@@ -788,12 +788,12 @@ namespace Pelvera.SPListX.Exporting
 				{
 					ResultNumber = -1;
 					kx = bg.avi();
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avj(), ex2);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avf(), bg.avj(), ex2);
 				}
 			}
 			catch (Exception ex3)
 			{
-				__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avk(), bg.avj(), ex3);
+				ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avk(), bg.avj(), ex3);
 			}
 			finally
 			{

@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception exc)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.avd(), bg.ave(), exc.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.avd(), bg.ave(), exc.Message);
             }
         }
 
@@ -274,7 +274,7 @@ namespace Pelvera.SPListX.Exporting
 
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auu(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auu(), ex.Message);
             }
         }
 
@@ -293,7 +293,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aut(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aut(), ex.Message);
             }         
         }
         /// <summary>
@@ -335,7 +335,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aus(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aus(), ex.Message);
             }
 
         }
@@ -383,7 +383,7 @@ namespace Pelvera.SPListX.Exporting
 
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aur(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aur(), ex.Message);
             }
         }
 
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aup(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aup(), ex.Message);
             }
 
             return dtRow;
@@ -465,7 +465,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auo(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auo(), ex.Message);
             }
         }
 
@@ -547,7 +547,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aun(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aun(), ex.Message);
             }
         }
 
@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aum(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aum(), ex.Message);
             }
         }
 
@@ -661,7 +661,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aul(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aul(), ex.Message);
             }
             return returnValue;
         }
@@ -721,7 +721,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auk(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auk(), ex.Message);
             }
 
         }
@@ -756,7 +756,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
             }
             finally
             {
@@ -795,7 +795,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.auj(), ex.Message);
             }
             finally
             {
@@ -864,7 +864,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aue(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aue(), ex.Message);
             }
         }
 
@@ -908,7 +908,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aty(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aty(),
                     ex.Message);
             }
         }
@@ -932,7 +932,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ati(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.ati(), ex.Message);
             }
         }
 
@@ -992,7 +992,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.ath(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.ath(), ex.Message);
             }
         }
 
@@ -1028,7 +1028,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.atb(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.atb(), ex.Message);
             }
         }
 
@@ -1088,7 +1088,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                 LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.asz(), ex.Message);
+                 LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.asz(), ex.Message);
             }
             return blnReturn;
         }

@@ -78,7 +78,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akl(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akl(), ex.Message);
             }
         }
 
@@ -108,7 +108,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akj(), ex.Message);
             }
         }
 
@@ -154,7 +154,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exx)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akg(), exx.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akg(), exx.Message);
             }
         }
 
@@ -182,7 +182,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akf(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.akf(), ex.Message);
             }
         }
 
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
             ir = Environment.UserDomainName + bg.acq() + Environment.UserName;
             try
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.ajy(), ir);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.ajy(), ir);
 
                 // For the online provider a fixed value replaces the user identity; otherwise om
                 // resolves it from gg.
@@ -209,11 +209,11 @@ namespace Pelvera.SPListX.Exporting
                 else
                     ir = om(gg);
 
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.aka(), ir);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), bg.aka(), ir);
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), ex.Message);
             }
             finally
             {
@@ -225,7 +225,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), bg.akd(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.akb(), bg.akd(), ex.Message);
                 }
             }
         }
@@ -304,7 +304,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajw(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajw(), ex.Message);
             }
         }
         #region Model Properties
@@ -435,12 +435,12 @@ namespace Pelvera.SPListX.Exporting
 
                     }
 
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
                     foreach (__n9571a7e38acef1757c493517.RemoteListField documentLibraryColumnInformation in listViewFormatted.GetListFields())
                     {
                         kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.GetFieldTypeName());
                     }
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
 
                     if (hw.ListRuleSettings.ApplyExportCondition)
                     {
@@ -482,7 +482,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), ex.Message);
             }
         }
 
@@ -500,7 +500,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.aiv(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aiu(), bg.aiv(), ex.Message);
             }
             finally
             {
@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahm(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahm(), ex.Message);
             }
         }
 
@@ -635,7 +635,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahl(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ahl(), ex.Message);
             }
         }
 

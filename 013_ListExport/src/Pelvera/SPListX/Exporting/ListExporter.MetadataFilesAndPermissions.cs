@@ -44,7 +44,7 @@ namespace Pelvera.SPListX.Exporting
                     // which is often more specific than the exception message. It is logged
                     // together with the message.
                     ResultRemarks = soapException.Detail.InnerText;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
                     {
                         url,
                         ResultRemarks,
@@ -56,7 +56,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 {
                     ResultRemarks = exception.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.azs(), bg.azt(), new object[]
                     {
                         url,
                         exception.Message
@@ -476,7 +476,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     {
                         iq = ex.Message;
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
                         {
                             bg.azn(),
                             hw.Metadata.MetadataFileExportPath,
@@ -756,7 +756,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     {
                         iq = ex.Message;
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
                         {
                             bg.azn(),
                             hw.Metadata.MetadataFileExportPath,
@@ -842,7 +842,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azg(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azg(), ex.Message);
                 }
             }
         }
@@ -890,7 +890,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         {
                                             resumeRowNumber = 1;
-                                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aze(), ex.Message);
+                                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aze(), ex.Message);
                                         }
                                     }
                                     result = true;
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azf(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azf(), ex.Message);
                 }
             }
             return result;
@@ -1002,7 +1002,7 @@ namespace Pelvera.SPListX.Exporting
                     catch (System.Exception ex)
                     {
                         {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azb(), new object[]
                             {
                                 bg.azc(),
                                 ex.Message
@@ -1117,7 +1117,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayz(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayz(), ex.Message);
                 }
             }
             return stringBuilder.ToString();
@@ -1140,7 +1140,7 @@ namespace Pelvera.SPListX.Exporting
             catch (System.Exception ex)
             {
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayt(), new object[]
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.ayt(), new object[]
                     {
                         value,
                         ex.Message

@@ -93,7 +93,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						// Any failure while choosing or opening the exporter is logged and
 						// swallowed, so the export continues without metadata.
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aff(), caught.Message);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aff(), caught.Message);
 					}
 				}
 			}
@@ -129,7 +129,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aew(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aew(), caught.Message);
 				}
 			}
 

@@ -85,7 +85,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // A parse error is logged together with the offending query and swallowed. The
                     // caller only sees a null result.
-                    __n0f2a9dcd9667be9004505617
+                    ErrorLogAccess
                                  .GetErrorLogWriter()
                                  .WriteToLog(
                                      bg.abq(),
@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // On any failure the custom query is returned as is, which is the same outcome
                     // as a missing part.
-                    __n0f2a9dcd9667be9004505617
+                    ErrorLogAccess
                                  .GetErrorLogWriter()
                                  .WriteToLog(
                                      bg.abe(),
@@ -466,7 +466,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         else
                         {
-                            __n0f2a9dcd9667be9004505617
+                            ErrorLogAccess
                                          .GetErrorLogWriter()
                                          .WriteToLog(
                                              bg.ө(),
@@ -484,7 +484,7 @@ namespace Pelvera.SPListX.Exporting
                         tx.kx = bg.abd();
                         tx.ResultRemarks = exception.Message;
 
-                        __n0f2a9dcd9667be9004505617
+                        ErrorLogAccess
                                      .GetErrorLogWriter()
                                      .WriteToLog(
                                          bg.abe(),
@@ -513,7 +513,7 @@ namespace Pelvera.SPListX.Exporting
                     // example at 100, 200 and 300. It is also logged at 0.
                     if (tx.handledItemCount % 100 == 0)
                     {
-                        __n0f2a9dcd9667be9004505617
+                        ErrorLogAccess
                                      .GetErrorLogWriter()
                                      .WriteToLog(
                                          bg.abe(),
@@ -527,7 +527,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // No exception leaves Export. Every failure is logged and the export moves on
                     // to the next item.
-                    __n0f2a9dcd9667be9004505617
+                    ErrorLogAccess
                                  .GetErrorLogWriter()
                                  .WriteToLog(
                                      bg.abe(),
@@ -660,7 +660,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The start time is logged before the cast, so the entry is written even when the
                 // cast below fails.
-                __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.ҹ(), bg.Һ(), System.DateTime.Now.ToString(bg.һ()));
+                ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.ҹ(), bg.Һ(), System.DateTime.Now.ToString(bg.һ()));
                 // This cast is outside the try. A result of another type escapes OnCollect as an
                 // InvalidCastException.
                 var searchData = (__nb4d7df16034c50d179745818.SearchResultParameters)result;
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // The logged values are the same four, in the same order, that are
                         // dispatched below.
-                        __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(),
+                        ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(),
                                                         new object[]
                                                         {
                                                             searchData.BYp5WZ(),
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (Exception exception)
                 {
                     // Errors from dispatching are logged and swallowed.
-                    __n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(), exception.Message);
+                    ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.Ә(), bg.ә(), exception.Message);
                 }
             }
 

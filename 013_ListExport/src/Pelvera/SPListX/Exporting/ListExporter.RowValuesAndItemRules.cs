@@ -80,7 +80,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfl(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfl(), ex.Message);
                 }
             }
         }
@@ -232,7 +232,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -487,7 +487,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bev(), ex.Message);
                 }
             }
         }
@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting
                     // of it, so the caller can show it.
                     result = MetadataRuleValidationResult.ErrorOccurred;
                     error = bg.bes() + ex.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bet(), ex.Message, he);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bet(), ex.Message, he);
                 }
             }
             return result;
@@ -617,7 +617,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.ber(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.ber(), ex.Message);
             }
             finally
             {
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beq(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beq(), ex.Message);
             }
             finally
             {
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bep(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bep(), ex.Message);
             }
             finally
             {
@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beo(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.beo(), ex.Message);
             }
             finally
             {
@@ -854,13 +854,13 @@ namespace Pelvera.SPListX.Exporting
                             startDate = endDate.AddDays(-6);
                             break;
                         default:
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), bg.beh());
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), bg.beh());
                             break;
                     }
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.beg(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinThisMonth)
@@ -873,7 +873,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bei(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bei(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastWeek)
@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bej(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bej(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.WithinLastMonth)
@@ -930,7 +930,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bek(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bek(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnToday)
@@ -943,7 +943,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bel(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bel(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.ChangedOnYesterday)
@@ -954,7 +954,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bem(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bem(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.LastOneWeek)
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ben(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ben(), ex.Message);
                 }
             }
             else if (range == DateRangeEnum.LastTwoWeek)
@@ -980,7 +980,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (System.Exception ex)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bri(), ex.Message);
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bri(), ex.Message);
                 }
             }
             rangeStart = startDate;
@@ -1010,7 +1010,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bee(), bg.bef(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bee(), bg.bef(), ex.Message);
             }
         }
 
@@ -1058,7 +1058,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bed(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.bdn(), bg.bed(), ex.Message);
             }
         }
     }

@@ -5,7 +5,7 @@ using System.Data;
 using System.IO;
 using System.Threading.Tasks;
 using Model = Pelvera.SPListX.Exporting.Model;
-using Log = LogAccess.__n0f2a9dcd9667be9004505617;
+using Log = LogAccess.ErrorLogAccess;
 using ExportList = __n9571a7e38acef1757c493517.SiteList;
 using ExportItem = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
 using ItemVersion = __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407;

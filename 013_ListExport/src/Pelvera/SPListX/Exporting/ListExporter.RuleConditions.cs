@@ -194,7 +194,7 @@ namespace Pelvera.SPListX.Exporting
                                 // incompatible field type.
                                 umLokZ = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
 
                                 break;
                             }
@@ -226,7 +226,7 @@ namespace Pelvera.SPListX.Exporting
                                 hl = bg.bhi() + missingFields + bg.bhn();
                                 lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), hl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), hl);
                         }
 
 
@@ -240,7 +240,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception ex)
             {
                 umLokZ = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
             }
         }
         /// <summary>
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 umLokZ = false;
                                 hl += bg.bhf() + rule.SubRules.DisplayName + bg.bhg();
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), bg.bhf() + rule.SubRules.DisplayName + bg.bhg());
                                 break;
                             }
                         }
@@ -433,7 +433,7 @@ namespace Pelvera.SPListX.Exporting
                                 hl = bg.bhi() +  missingFields + bg.bhj();
                                 lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), hl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), hl);
                         }
                     }
                     // hg is rebuilt after every rule, so a rule that throws leaves the earlier
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception ex)
             {
                 umLokZ = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
             }
         }
 
@@ -543,7 +543,7 @@ namespace Pelvera.SPListX.Exporting
             catch (Exception ex)
             {
                 isMatch = false;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bgi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bgi(), ex.Message);
             }
             return isMatch;
         }
@@ -696,7 +696,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bgc(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bgc(), ex.Message);
             }
         }
 
@@ -812,7 +812,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfu(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bfu(), ex.Message);
             }
         }
 
@@ -920,7 +920,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.brj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.brj(), ex.Message);
             }
         }
 

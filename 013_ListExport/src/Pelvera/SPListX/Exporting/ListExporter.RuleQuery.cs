@@ -255,7 +255,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         status = false;
                                         exceptionMessage = exc.Message;
-                                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
+                                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
                                     }
                                     finally
                                     {
@@ -376,7 +376,7 @@ namespace Pelvera.SPListX.Exporting
                                 // and may stamp dates on saveDirectory.
                                 if (listItemHasFolderStructureInformationFlag != null && listItemHasFolderStructureInformationFlag.__n7833a596e91f83b1fc5ecb62() && (!isViewItemsExport))
                                 {
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.aub(), be.als(), string.Format(be.auc(), listItemHasFolderStructureInformationFlag.BYp5WZ()));
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.aub(), be.als(), string.Format(be.auc(), listItemHasFolderStructureInformationFlag.BYp5WZ()));
                                     return false;
                                 }
 
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
                                 {
                                     status = false;
                                     exceptionMessage = exc.Message;
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exceptionMessage);
                                 }
                                 finally
                                 {
@@ -570,7 +570,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     catch (Exception exc)
                     {
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exc.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.atv(), be.atw(), exc.Message);
                     }
                     finally
                     {
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             catch (Exception exc)
                             {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aul(), exc.Message);
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aul(), exc.Message);
                             }
                             finally
                             {
@@ -708,11 +708,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             finally
                             {
@@ -781,11 +781,11 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         finally
                         {
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
             finally
@@ -826,7 +826,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
 
@@ -1009,7 +1009,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.ags(), be.atr(), exc.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.atr(), exc.Message);
             }
         }
 
@@ -1084,7 +1084,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.akj(), be.atj(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.akj(), be.atj(), ex.Message);
             }
             return expandedRules;
         }
@@ -1104,7 +1104,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception exc)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(be.akj(), be.atf(), exc.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.akj(), be.atf(), exc.Message);
             }
             return DateTime.MinValue;
         }

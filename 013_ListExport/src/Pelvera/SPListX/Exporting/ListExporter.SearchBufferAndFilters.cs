@@ -9,7 +9,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Globalization;
 using __na963f81adc3205f5338c655e;
-using Logger = LogAccess.__n0f2a9dcd9667be9004505617;
+using Logger = LogAccess.ErrorLogAccess;
 using VersionSelector = __n8831e52a606fea458d2c00e5.WebConnection;
 
 namespace Pelvera.SPListX.Exporting

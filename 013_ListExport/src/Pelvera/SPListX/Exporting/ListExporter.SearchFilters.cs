@@ -179,7 +179,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(),
                     bg.aou(), ex.Message);
             }
         }
@@ -238,7 +238,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.act(), bg.aoi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.act(), bg.aoi(), ex.Message);
             }
             // If an exception occurs, this holds only the rules added before it.
             return returnRules;
@@ -255,7 +255,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.act(), bg.aoa(), ex.Message);
                 return System.DateTime.MinValue;
             }
@@ -348,7 +348,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.act(), bg.any(), ex.Message);
             }
             return exportEndDate;
@@ -379,7 +379,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (System.Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(),
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(),
                     bg.anx(), ex.Message);
             }
             return strLookup;
@@ -431,7 +431,7 @@ namespace Pelvera.SPListX.Exporting
                                     // here, so the search can go on without them.
                                     this.js = ju.__n7ed5691269936f9d224384a6();
                                     this.scopeDisplayGroups = ju.GetScopes();
-                                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                         bg.ama(), bg.ant(), new object[] { this.scopeDisplayGroups.__nf39aa3e85a3b7f8f08a00fcd().ToString(), this.js.__nf39aa3e85a3b7f8f08a00fcd().ToString() });
                                 }
                                 catch (System.Exception)
@@ -460,7 +460,7 @@ namespace Pelvera.SPListX.Exporting
                 this.ResultRemarks = ex.Message;
                 this.ResultNumber = -500;
                 this.searchErrorMessage = bg.anw();
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.ama(), bg.ant(), ex.Message);
             }
             return searchServiceType;
@@ -509,7 +509,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.ama(),
                     bg.ans(), ex.Message);
             }
@@ -546,7 +546,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.ama(),
                     bg.anr(), ex.Message);
             }
@@ -639,7 +639,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.aen(), bg.anq(), ex.Message);
             }
         }
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.aen(), bg.ane(), ex.Message);
             }
             return retval;
@@ -732,7 +732,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     bg.amz(), bg.ana(), ex.Message);
             }
             return filter_.ToString();

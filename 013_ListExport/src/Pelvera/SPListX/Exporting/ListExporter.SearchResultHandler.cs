@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.kx = bg.adh();
 						tc.rb();
 						tc.pq(fileUrl, tc.ku, 0d, 0d, 0d, 0d);
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aeo(), caught.Message);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.aeo(), caught.Message);
 					}
 				}
 				finally

@@ -107,7 +107,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // A null entry is logged and reported as a row with zero counts,
                                 // and the loop moves on.
-                                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.baq());
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.baq());
                                 currentUrl = string.Empty;
                                 ResultNumber = -700;
                                 ResultRemarks = sourcePath;
@@ -122,14 +122,14 @@ namespace Pelvera.SPListX.Exporting
                         }
                         catch (Exception ex)
                         {
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.bas(), ex.Message);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), bg.bas(), ex.Message);
                         }
                     }
                 }
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bap(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
                     // The remote type reported through objectType chooses which branch below runs.
                     object remoteObject = currentList.GetWeb().__n86160922911807d518cf89cb(ObjectUrl, ref objectType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
                     {
                         // Establish Web for Processing
@@ -378,7 +378,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.bam(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -434,7 +434,7 @@ namespace Pelvera.SPListX.Exporting
                             pq(LoggedObjectPath, ku, 0, 0, 0, 0);
                             ri();
                             rj();
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == RemoteObjectType.SPWeb && hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow)
@@ -623,7 +623,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.agi(), ex.Message);
             }
             return ListExporter.ProcessState.None;
         }
@@ -662,7 +662,7 @@ namespace Pelvera.SPListX.Exporting
                         iq = ou(iq, bg.bae() + ex.Message);
                         // Each close failure is counted, which later downgrades a Complete result.
                         taskErrorCount++;
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.baf(), ex.Message);
                     }
                     finally
                     {
@@ -693,7 +693,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), bg.bah(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), bg.bah(), ex.Message);
             }
             try
             {
@@ -705,7 +705,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.bag(), ex.Message);
             }
             // A run that otherwise completed is downgraded to Incomplete when any error was
             // counted in taskErrorCount, such as a failed close here or a failed batch file load.
@@ -755,7 +755,7 @@ namespace Pelvera.SPListX.Exporting
                 iw = ix > 0;
                 __n4298f007b9e97f2cb81a2057();
                 jn.Clear();
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
                 if (mh == ExportResult.Complete)
                 {
                     runResult = RunTaskResult.Complete;
@@ -785,9 +785,9 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), taskName, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), taskName, ex.Message);
             }
-            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), runResult.ToString());
+            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.ajx(), runResult.ToString());
             return runResult;
         }
         /// <summary>
@@ -803,7 +803,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(this.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(this.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
             }
             return false;
         }
@@ -840,7 +840,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.baa(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.baa(), ex.Message);
             }
             return userName;
         }
@@ -899,13 +899,13 @@ namespace Pelvera.SPListX.Exporting
                 else
                 {
                     ip = bg.azv();
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azw(), bg.azx());
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azw(), bg.azx());
                 }
             }
             catch (Exception ex)
             {
                 taskErrorCount++;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azy(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.azy(), ex.Message);
                 // A missing file gets a fixed message. Otherwise the exception text itself is
                 // shown.
                 if (!File.Exists(hw.BatchOptions.BatchFileName))

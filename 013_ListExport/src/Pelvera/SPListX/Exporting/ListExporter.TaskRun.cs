@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
                             kl(LoggedObjectPath, dz, 0, 0, 0, 0);
                             ja();
                             jb();
-                            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), ObjectUrl);
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ahp(), objectType.ToString(), ObjectUrl);
                         }
                     }
                     else if (objectType == (RemoteObjectType)2 && fz.SearchRuleSettings.SearchEnumeration == SearchRuleSettings.SearchEnumerationType.SearchByMethod)
@@ -314,7 +314,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                     b.ar.vl(), b.ar.ahp(), ex.Message);
             }
 
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         gl = jr(gl, b.ar.ahf() + ex.Message);
                         taskErrorCount++;
-                        LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahg(), ex.Message);
                     }
                     finally
                     {
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), b.ar.ahi(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), b.ar.ahi(), ex.Message);
             }
 
             #endregion
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahh(), ex.Message);
             }
             #endregion
 
@@ -469,7 +469,7 @@ namespace Pelvera.SPListX.Exporting
                 __n4298f007b9e97f2cb81a2057();
                 hb.Clear();
 
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), fl.ToString());
 
                 // Incomplete and CouldntContinue both map to InCompleteByException. Any other fl
                 // value keeps that default.
@@ -484,10 +484,10 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), taskName, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), taskName, ex.Message);
             }
 
-            LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), runResult.ToString());
+            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.ahe(), runResult.ToString());
             return runResult;
         }
 
@@ -504,7 +504,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
                 return false;
             }
             return false;
@@ -533,7 +533,7 @@ namespace Pelvera.SPListX.Exporting
             }
             catch (Exception ex)
             {
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aha(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.aha(), ex.Message);
             }
             return sharedNetworkPath;
         }
@@ -601,12 +601,12 @@ namespace Pelvera.SPListX.Exporting
                     return true;
                 }
                 gk = b.ar.agv();
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agw(), b.ar.agx());
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agw(), b.ar.agx());
             }
             catch (Exception ex)
             {
                 taskErrorCount++;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agy(), ex.Message);
                 // When the batch file is absent, gk gets the fixed agz text instead of the
                 // exception message.
                 if (!System.IO.File.Exists(fz.BatchOptions.BatchFileName)) gk = b.ar.agz();
@@ -644,12 +644,12 @@ namespace Pelvera.SPListX.Exporting
                 // For SOAP faults, the detail text from the server is kept instead of the generic
                 // message.
                 ResultRemarks = ex.Detail.InnerText;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ResultRemarks, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ResultRemarks, ex.Message);
             }
             catch (Exception ex)
             {
                 ResultRemarks = ex.Message;
-                LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ex.Message);
+                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, ex.Message);
             }
             finally
             {
@@ -881,7 +881,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (Exception ex)
                 {
                     gl = ex.Message;
-                    LogAccess.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), b.ar.agr(),
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.agf(), b.ar.agr(),
                                                     fz.Metadata.MetadataFileExportPath, ex.Message);
                 }
             }

@@ -70,7 +70,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception obj)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
 				}
 				return returnXmlNode;
 			}
@@ -129,7 +129,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), caught.Message);
 				}
 				return appendFilter;
 			}
@@ -195,7 +195,7 @@ namespace Pelvera.SPListX.Exporting
 						td.ResultNumber = -11;
 						td.kx = bg.aee();
 						td.ResultRemarks = caught.Message;
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), new object[] { caught.Message, caught.StackTrace });
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), new object[] { caught.Message, caught.StackTrace });
 					}
 					finally
 					{
@@ -217,12 +217,12 @@ namespace Pelvera.SPListX.Exporting
 					if ((td.handledItemCount != 0)
 						&& (td.handledItemCount % 100 == 0))
 					{
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.handledItemCount);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.handledItemCount);
 					}
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeh(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aef(), bg.aeh(), caught.Message);
 				}
 			}
 
@@ -364,7 +364,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception obj)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
 				}
 				return returnXmlNode;
 			}
@@ -420,7 +420,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception obj)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), obj.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.abn(), obj.Message);
 				}
 				return appendFilter;
 			}
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), bg.ady());
+							ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), bg.ady());
 						}
 					}
 					catch (Exception caught)
@@ -589,7 +589,7 @@ namespace Pelvera.SPListX.Exporting
 						tj.ResultNumber = -11;
 						tj.kx = bg.adz();
 						tj.ResultRemarks = caught.Message;
-						__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), caught.Message);
+						ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.adx(), caught.Message);
 					}
 					finally
 					{
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
 				}
 				catch (Exception caught)
 				{
-					__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(bg.aea(), bg.aeb(), caught.Message);
+					ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aea(), bg.aeb(), caught.Message);
 				}
 			}
 		}

@@ -77,7 +77,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     ResultNumber = -7;
                                     ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
-                                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
+                                    RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
                                 finally
                                 {
@@ -101,7 +101,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         ResultNumber = -7;
                         ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
                     finally
                     {
@@ -218,7 +218,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     ResultNumber = -7;
                                     ResultRemarks = ex.Message;
                                     cn = s8MOg.p.afj();
-                                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
+                                    RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afk(), ex.Message);
                                 }
                                 finally
                                 {
@@ -243,7 +243,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         ResultNumber = -7;
                         ResultRemarks = ex.Message;
                         cn = s8MOg.p.afj();
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.afm(), ex.Message);
                     }
                     finally
                     {
@@ -423,7 +423,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 catch (System.Exception ex)
                 {
-                    RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.adg(), s8MOg.p.afc(), ex.Message);
+                    RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.adg(), s8MOg.p.afc(), ex.Message);
                 }
                 succeeded = file.SaveMetadata();
 
@@ -447,7 +447,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.zm(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.zm(), ex.Message);
                     }
                     ResultNumber = -800;
                     cn = s8MOg.p.adi();
@@ -462,7 +462,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.afe(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.afd(), s8MOg.p.adg(), s8MOg.p.afe(), ex.Message);
                     }
                     ResultRemarks = "";
                     cn = s8MOg.p.aff();
@@ -726,14 +726,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
                     }
                 }
                 return summary.Length == 0 ? string.Empty : summary.ToString();
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
             }
             finally
             {
@@ -775,14 +775,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
+                        RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aey(), ex.Message);
                     }
                 }
                 return summary.Length == 0 ? string.Empty : summary.ToString();
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aez(), ex.Message);
             }
             finally
             {
@@ -825,7 +825,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aex(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aex(), ex.Message);
             }
         }
 
@@ -886,7 +886,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aew(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aew(), ex.Message);
             }
 
             return message;
@@ -949,7 +949,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aev(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aev(), ex.Message);
             }
 
             return message;
@@ -1055,7 +1055,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Exception ex)
             {
                 message = ex.Message;
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aeu(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aeu(), ex.Message);
             }
 
             return message;
@@ -1101,7 +1101,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aej(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aej(), ex.Message);
             }
 
             return result;
@@ -1118,7 +1118,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aei(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aeh(), s8MOg.p.aei(), ex.Message);
             }
         }
 
@@ -1171,7 +1171,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Exception ex)
             {
-                RG6vRZ.__n0f2a9dcd9667be9004505617.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aeg(), ex.Message);
+                RG6vRZ.ErrorLogAccess.GetErrorLogWriter().WriteToLog(s8MOg.p.aaq(), s8MOg.p.aeg(), ex.Message);
             }
             finally
             {

@@ -6,7 +6,7 @@ namespace LogAccess
 	/// The application's error log writer under the name that the list exporter, updater and evaluation
 	/// counter classes call; it is <see cref="Logging.LogManager.GetLogger"/>.
 	/// </summary>
-	public static class __n0f2a9dcd9667be9004505617
+	public static class ErrorLogAccess
 	{
 		public static IErrorLogWriter GetErrorLogWriter()
 		{
