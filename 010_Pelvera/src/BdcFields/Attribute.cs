@@ -684,7 +684,7 @@ namespace BdcFields {
                 RetValue = OldValue.Trim();
                 try {
                     if (!(RetValue.StartsWith(ResourceStrings.bnw(), StringComparison.InvariantCultureIgnoreCase))) {
-                        RetValue = ResourceStrings.bnx() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(OldValue.Trim()) + ResourceStrings.bny();
+                        RetValue = ResourceStrings.bnx() + ListValueSplitter.CsvFormatter.Quotes(OldValue.Trim()) + ResourceStrings.bny();
                     }
                 } catch (Exception ex) {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bnz(), OldValue, ex.Message);
@@ -709,7 +709,7 @@ namespace BdcFields {
                         if (!lastSegment.EndsWith(ResourceStrings.Ρ()) && lastSegment.LastIndexOf(ResourceStrings.Ρ()) > -1) {
                             lastSegment = lastSegment.Substring(lastSegment.LastIndexOf(ResourceStrings.Ρ()) + 1);
                         }
-                        RetValue = ResourceStrings.bnt() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(value.Trim()) + ResourceStrings.bnu() + lastSegment + ResourceStrings.bns();
+                        RetValue = ResourceStrings.bnt() + ListValueSplitter.CsvFormatter.Quotes(value.Trim()) + ResourceStrings.bnu() + lastSegment + ResourceStrings.bns();
                     }
                 } catch (Exception ex) {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bnv(), value, ex.Message);

@@ -525,7 +525,7 @@ namespace BdcFields
                     {
                         if (error != String.Empty && error.EndsWith(ResourceStrings.ϋ()) == false)
                             error = error + ResourceStrings.ϋ();
-                        error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                        error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.Quotes(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                     }
                 }
 
@@ -559,7 +559,7 @@ namespace BdcFields
                             if (itemId != ResourceStrings.Щ())
                                 itemIds += ResourceStrings.arw() + itemId + ResourceStrings.arw();
                             else
-                                error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(lookupValue) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                                error = error + ResourceStrings.auc() + ListValueSplitter.CsvFormatter.Quotes(lookupValue) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                         }
                     }
                 }

@@ -643,7 +643,7 @@ namespace BdcFields
                         {
                             error = error + ResourceStrings.ϋ();
                         }
-                        error = error + ResourceStrings.auc() + CsvFormatter.__n96f397fa6b31703baea07a75(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                        error = error + ResourceStrings.auc() + CsvFormatter.Quotes(value) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                     }
                 }
                 // displayValue is set only when resolving changed the text. An unchanged value
@@ -691,7 +691,7 @@ namespace BdcFields
                             }
                             else
                             {
-                                error = error + ResourceStrings.auc() + CsvFormatter.__n96f397fa6b31703baea07a75(lookup) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
+                                error = error + ResourceStrings.auc() + CsvFormatter.Quotes(lookup) + ResourceStrings.aud() + field.Title + ResourceStrings.aue();
                             }
                         }
                     }

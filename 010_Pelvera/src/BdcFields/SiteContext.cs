@@ -808,7 +808,7 @@ namespace BdcFields
                 try
                 {
                     // Search in the metadata gathered
-                    rows = userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.__n96f397fa6b31703baea07a75(string.Concat(ResourceStrings.blg(), ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16.__ndfb3d05dbb3e022bf5dc94d8(name))), ResourceStrings.blh(), CsvFormatter.__n96f397fa6b31703baea07a75(name), ResourceStrings.bli(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                    rows = userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16.__ndfb3d05dbb3e022bf5dc94d8(name))), ResourceStrings.blh(), CsvFormatter.Quotes(name), ResourceStrings.bli(), CsvFormatter.Quotes(name)));
 
                     if (rows != null)
                     {
@@ -822,7 +822,7 @@ namespace BdcFields
                             rows = null;
 
                             // Search by login name
-                            rows = this.userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.__n96f397fa6b31703baea07a75(string.Concat(ResourceStrings.blg(), ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16.__ndfb3d05dbb3e022bf5dc94d8(name)))));
+                            rows = this.userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16.__ndfb3d05dbb3e022bf5dc94d8(name)))));
 
                             // DataTable.Select returns an empty array rather than null when
                             // nothing matches. Each next filter (login name, then blj(), blk(),
@@ -833,19 +833,19 @@ namespace BdcFields
                             {
                                 rows = null;
 
-                                rows = this.userTable.Select(string.Concat(ResourceStrings.blj(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                                rows = this.userTable.Select(string.Concat(ResourceStrings.blj(), CsvFormatter.Quotes(name)));
 
                                 if ((rows != null) && (rows.Length <= 0))
                                 {
                                     rows = null;
 
-                                    rows = this.userTable.Select(string.Concat(ResourceStrings.blk(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                                    rows = this.userTable.Select(string.Concat(ResourceStrings.blk(), CsvFormatter.Quotes(name)));
 
                                     if ((rows != null) && (rows.Length <= 0))
                                     {
                                         rows = null;
 
-                                        rows = this.userTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                                        rows = this.userTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.Quotes(name)));
                                     }
                                 }
                             }
@@ -926,7 +926,7 @@ namespace BdcFields
             try
             {
                 // Search in the groups gathered
-                rows = this.groupTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.__n96f397fa6b31703baea07a75(name)));
+                rows = this.groupTable.Select(string.Concat(ResourceStrings.blc(), CsvFormatter.Quotes(name)));
 
                 if ((rows != null) && (rows.Length > 0))
                 {

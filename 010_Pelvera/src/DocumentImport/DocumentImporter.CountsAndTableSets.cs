@@ -281,7 +281,7 @@ namespace DocumentImport
 							{
 								// Attribute values are escaped before they are placed inside
 								// quotes so they cannot break the generated markup.
-								builder.Append(String.Concat(attribute.Name, Resources.ResourceStrings.Є(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(attribute.Value), Resources.ResourceStrings.Ө()));
+								builder.Append(String.Concat(attribute.Name, Resources.ResourceStrings.Є(), ListValueSplitter.CsvFormatter.Quotes(attribute.Value), Resources.ResourceStrings.Ө()));
 							}
 
 							builder.Append(Resources.ResourceStrings.bnu());

@@ -749,14 +749,14 @@ namespace DocumentImport {
                     // passed to Rename.
                     if (folderName.Contains(Resources.ResourceStrings.Ρ()))
                     {
-                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.cog(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.coh()), ResultRemarks);
+                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.cog(), ListValueSplitter.CsvFormatter.Quotes(folderName), Resources.ResourceStrings.coh()), ResultRemarks);
                     }
                     else
                     {
                         result = document.Rename(folderName);
                         if (result)
                         {
-                            fb = string.Concat(Resources.ResourceStrings.coi(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
+                            fb = string.Concat(Resources.ResourceStrings.coi(), ListValueSplitter.CsvFormatter.Quotes(folderName));
                         }
                     }
                 }
@@ -779,7 +779,7 @@ namespace DocumentImport {
                 // separator and result stayed true.
                 if (!result)
                 {
-                    fb = string.Concat(Resources.ResourceStrings.coj(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
+                    fb = string.Concat(Resources.ResourceStrings.coj(), ListValueSplitter.CsvFormatter.Quotes(folderName));
                     if (errorText != string.Empty)
                     {
                         ResultRemarks = CombinePath(ResultRemarks, errorText);
@@ -805,14 +805,14 @@ namespace DocumentImport {
                     // renamed.
                     if (folderName.Contains(Resources.ResourceStrings.Ρ()))
                     {
-                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.coc(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName), Resources.ResourceStrings.cod()), ResultRemarks);
+                        ResultRemarks = CombinePath(string.Concat(Resources.ResourceStrings.coc(), ListValueSplitter.CsvFormatter.Quotes(folderName), Resources.ResourceStrings.cod()), ResultRemarks);
                     }
                     else
                     {
                         result = item.Rename(folderName);
                         if (result)
                         {
-                            fb = string.Concat(Resources.ResourceStrings.coe(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
+                            fb = string.Concat(Resources.ResourceStrings.coe(), ListValueSplitter.CsvFormatter.Quotes(folderName));
                         }
                     }
                 }
@@ -831,7 +831,7 @@ namespace DocumentImport {
             {
                 if (!result)
                 {
-                    fb = string.Concat(Resources.ResourceStrings.cof(), ListValueSplitter.CsvFormatter.__n96f397fa6b31703baea07a75(folderName));
+                    fb = string.Concat(Resources.ResourceStrings.cof(), ListValueSplitter.CsvFormatter.Quotes(folderName));
                     if (errorText != string.Empty)
                     {
                         ResultRemarks = CombinePath(ResultRemarks, errorText);

@@ -52,7 +52,7 @@ namespace CryptoHelper
     public static class FilterFormatter
     {
         /// <summary>The value as a quoted literal.</summary>
-        public static string __n96f397fa6b31703baea07a75(string value)
+        public static string Quotes(string value)
         {
             return "'" + Escape(value) + "'";
         }

@@ -174,7 +174,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value + StringTable.ұ())
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value + StringTable.ұ())
 											});
 										}
 										else if (subRules.Operator == StringTable.ReadText1902())
@@ -185,7 +185,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value)
 											});
 										}
 										else if (subRules.Operator == StringTable.ё())
@@ -214,7 +214,7 @@ namespace ListExport
 																StringTable.о(),
 																subRules.InternalName,
 																StringTable.ReadText1892(),
-																CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + part + StringTable.ұ()),
+																CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + part + StringTable.ұ()),
 																StringTable.г()
 															});
 														}
@@ -241,7 +241,7 @@ namespace ListExport
 													StringTable.о(),
 													subRules.InternalName,
 													StringTable.ReadText1892(),
-													CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value + StringTable.ұ())
+													CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value + StringTable.ұ())
 												});
 											}
 										}
@@ -253,7 +253,7 @@ namespace ListExport
 												StringTable.ReadText1922(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942())
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942())
 											});
 										}
 										else if (subRules.Type == StringTable.Ү())
@@ -307,7 +307,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										else
@@ -320,7 +320,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										// The rule text is scanned for the condition just built,
@@ -479,7 +479,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value + StringTable.ұ())
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value + StringTable.ұ())
 											});
 										}
 										else if (subRules.Operator == StringTable.ReadText1902())
@@ -490,7 +490,7 @@ namespace ListExport
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value)
 											});
 										}
 										else if (subRules.Operator == StringTable.ё())
@@ -514,7 +514,7 @@ namespace ListExport
 																StringTable.о(),
 																subRules.InternalName,
 																StringTable.ReadText1892(),
-																CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + part + StringTable.ұ()),
+																CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + part + StringTable.ұ()),
 																StringTable.г()
 															});
 														}
@@ -536,7 +536,7 @@ namespace ListExport
 													StringTable.о(),
 													subRules.InternalName,
 													StringTable.ReadText1892(),
-													CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ұ() + subRules.Value + StringTable.ұ())
+													CryptoHelper.FilterFormatter.Quotes(StringTable.ұ() + subRules.Value + StringTable.ұ())
 												});
 											}
 										}
@@ -548,11 +548,11 @@ namespace ListExport
 												StringTable.ReadText1922(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942()),
+												CryptoHelper.FilterFormatter.Quotes(StringTable.ReadText1932() + subRules.Value + StringTable.ReadText1942()),
 												StringTable.ReadText1952(),
 												subRules.InternalName,
 												StringTable.ReadText1962(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value),
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value),
 												StringTable.ά()
 											});
 										}
@@ -603,7 +603,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										else if (subRules.Type == StringTable.ү())
@@ -620,7 +620,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(flagValue)
+												CryptoHelper.FilterFormatter.Quotes(flagValue)
 											});
 										}
 										else if (subRules.DisplayName.ToLower() == StringTable.ReadText0272() && subRules.Type == StringTable.ReadStringAt9142Len8())
@@ -638,7 +638,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										else
@@ -651,7 +651,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ж(),
-												CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(subRules.Value)
+												CryptoHelper.FilterFormatter.Quotes(subRules.Value)
 											});
 										}
 										if (rule.InternalRule.Contains(condition))
@@ -932,7 +932,7 @@ namespace ListExport
 						// Exactly one matching row in gw is required. Column 1 holds the date and
 						// column 3 an extra value. Zero rows or several rows fall back to
 						// DateTime.MinValue.
-						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(record.__na125081a0ea7a5c88b26f709()));
+						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.__na125081a0ea7a5c88b26f709()));
 						if (array != null && array.Length == 1)
 						{
 							object[] itemArray = array[0].ItemArray;
@@ -982,7 +982,7 @@ namespace ListExport
 					string value;
 					if (record.__ncaf97de34d89f8a7e0b0c006())
 					{
-						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(record.__na125081a0ea7a5c88b26f709()));
+						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(record.__na125081a0ea7a5c88b26f709()));
 						if (array2 != null && array2.Length == 1)
 						{
 							object[] itemArray2 = array2[0].ItemArray;
@@ -1051,7 +1051,7 @@ namespace ListExport
 					string value;
 					if (item.__ncaf97de34d89f8a7e0b0c006())
 					{
-						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(item.__na125081a0ea7a5c88b26f709()));
+						array = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.__na125081a0ea7a5c88b26f709()));
 						if (array != null && array.Length == 1)
 						{
 							object[] itemArray = array[0].ItemArray;
@@ -1100,7 +1100,7 @@ namespace ListExport
 					string value;
 					if (item.__ncaf97de34d89f8a7e0b0c006())
 					{
-						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(item.__na125081a0ea7a5c88b26f709()));
+						DataRow[] array2 = this.gw.Select(StringTable.ReadText1672() + CryptoHelper.FilterFormatter.Quotes(item.__na125081a0ea7a5c88b26f709()));
 						if (array2 != null && array2.Length == 1)
 						{
 							object[] itemArray2 = array2[0].ItemArray;

@@ -490,7 +490,7 @@ namespace ListExport
             {
                 // The file path is run through a formatter before it goes into the provider
                 // connection string.
-                string str2 = CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(FileSystemHelpers.FileHelper.vx(outputFilePath));
+                string str2 = CryptoHelper.FilterFormatter.Quotes(FileSystemHelpers.FileHelper.vx(outputFilePath));
 
                 string connectionString = StringTable.ReadStringAt13148Len92() + str2 + StringTable.ReadStringAt44818Len90();
 

@@ -16,7 +16,7 @@ Namespace SecureStrings
         End Function
 
         ''' <summary>The other versions' name of FormatValue (the condition form).</summary>
-        Public Shared Function __n96f397fa6b31703baea07a75(ByVal value As String) As String
+        Public Shared Function Quotes(ByVal value As String) As String
             Return FormatValue(value)
         End Function
 

@@ -322,10 +322,10 @@ namespace SheetReading {
 				// startIndex 0 with count 1 asks the workbook reader for two rows from position 1.
 				if(SheetReader.ReadPage(this, 0, 1)) {
 					if(contentTable.Columns.IndexOf(App.Migration.Strings.bmt()) == -1) {
-						strError = App.Migration.Strings.dzv() + TokenEncoder.FormatHelper.__n96f397fa6b31703baea07a75(sourceFileName);
+						strError = App.Migration.Strings.dzv() + TokenEncoder.FormatHelper.Quotes(sourceFileName);
 						isError = true;
 					} else if(contentTable.Columns.IndexOf(App.Migration.Strings.bmu()) == -1) {
-						strError = App.Migration.Strings.ªэ() + TokenEncoder.FormatHelper.__n96f397fa6b31703baea07a75(sourceFileName);
+						strError = App.Migration.Strings.ªэ() + TokenEncoder.FormatHelper.Quotes(sourceFileName);
 						isError = true;
 					}
 					// This check runs even after an earlier one failed, so when both fail the
@@ -333,7 +333,7 @@ namespace SheetReading {
 					if(columnType.Contains(App.Migration.Strings.bki())) {
 						if(fileName.EndsWith(App.Migration.Strings.ªщ())) {
 							if(contentTable.Columns.IndexOf(App.Migration.Strings.bmv()) == -1) {
-								strError = App.Migration.Strings.ªъ() + TokenEncoder.FormatHelper.__n96f397fa6b31703baea07a75(sourceFileName);
+								strError = App.Migration.Strings.ªъ() + TokenEncoder.FormatHelper.Quotes(sourceFileName);
 								isError = true;
 							}
 						}
@@ -380,18 +380,18 @@ namespace SheetReading {
 				// and key if the constructor built them, is handed to the reader to fill.
 				if(SheetReader.LoadContentTable(this)) {
 					if(contentTable.Columns.IndexOf(App.Migration.Strings.bmt()) == -1) {
-						strError = App.Migration.Strings.dzv() + TokenEncoder.FormatHelper.__n96f397fa6b31703baea07a75(sourceFileName);
+						strError = App.Migration.Strings.dzv() + TokenEncoder.FormatHelper.Quotes(sourceFileName);
 						isError = true;
 					} else if(contentTable.Columns.IndexOf(App.Migration.Strings.bmu()) == -1) {
 						// The missing-sheet message here comes from Strings.ªш(), not the
 						// Strings.ªэ() used in the paged Open.
-						strError = App.Migration.Strings.ªш() + TokenEncoder.FormatHelper.__n96f397fa6b31703baea07a75(sourceFileName);
+						strError = App.Migration.Strings.ªш() + TokenEncoder.FormatHelper.Quotes(sourceFileName);
 						isError = true;
 					}
 					if(columnType.Contains(App.Migration.Strings.bki())) {
 						if(fileName.EndsWith(App.Migration.Strings.ªщ())) {
 							if(contentTable.Columns.IndexOf(App.Migration.Strings.bmv()) == -1) {
-								strError = App.Migration.Strings.ªъ() + TokenEncoder.FormatHelper.__n96f397fa6b31703baea07a75(sourceFileName);
+								strError = App.Migration.Strings.ªъ() + TokenEncoder.FormatHelper.Quotes(sourceFileName);
 								isError = true;
 							}
 						}

@@ -477,7 +477,7 @@ Partial Public Class ExportTaskPage
 
                         ' The library name passes through ValueFormatter before being joined to
                         ' the clu() filter expression.
-                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.__n96f397fa6b31703baea07a75(library.Name))
+                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.Quotes(library.Name))
 
                         Dim folders As Int32 = 0
                         Dim files As Int32 = 0
@@ -568,7 +568,7 @@ Partial Public Class ExportTaskPage
                     ' progress.
                     For Each library As LibrarySettings.LibraryRow In libraries.Rows
 
-                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.__n96f397fa6b31703baea07a75(library.Name))
+                        Dim libraryRows() As DataRow = statistics.Select(MessageText.clu() & ValueFormatter.Quotes(library.Name))
 
                         Dim shownRows As Int32 = 0
                         Dim folders As Int32 = 0
@@ -774,9 +774,9 @@ Partial Public Class ExportTaskPage
                             writer.AppendRow(New Object() {pairNumber & MessageText.cpa(), destinationName, pair.Remarks}, True)
                             ' External types and associated fields belong to a pair by export
                             ' index; content types belong to the library by name.
-                            Dim externalRows As DataRow() = externalTypes.Select(MessageText.cpb() & ValueFormatter.__n96f397fa6b31703baea07a75(exportIndex), MessageText.clv())
+                            Dim externalRows As DataRow() = externalTypes.Select(MessageText.cpb() & ValueFormatter.Quotes(exportIndex), MessageText.clv())
 
-                            Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.__n96f397fa6b31703baea07a75(library.Name), MessageText.clv())
+                            Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.Quotes(library.Name), MessageText.clv())
 
                             If externalRows.Length > 0 Then
                                 Dim separator As String = MessageText.bef()
@@ -811,7 +811,7 @@ Partial Public Class ExportTaskPage
 
                             End If
 
-                            Dim fieldRows As DataRow() = associatedFields.Select(MessageText.cpb() & ValueFormatter.__n96f397fa6b31703baea07a75(exportIndex), MessageText.cph())
+                            Dim fieldRows As DataRow() = associatedFields.Select(MessageText.cpb() & ValueFormatter.Quotes(exportIndex), MessageText.cph())
                             Dim hasFields As Boolean = False
                             If fieldRows.Length > 0 Then
                                 writer.AppendRow(New Object() {MessageText.cpi(), MessageText.cpj()}, True)
@@ -1369,7 +1369,7 @@ Partial Public Class ExportTaskPage
                     Dim libraryNumber As Int32 = 1
                     For Each library As DataRow In libraries.Rows
 
-                        Dim libraryRows As DataRow() = statistics.Select(MessageText.clu() & ValueFormatter.__n96f397fa6b31703baea07a75(library(MessageText.clv())), MessageText.clw())
+                        Dim libraryRows As DataRow() = statistics.Select(MessageText.clu() & ValueFormatter.Quotes(library(MessageText.clv())), MessageText.clw())
 
                         Dim libraryStatus As String = String.Empty
                         Dim libraryKind As Int32 = 0
@@ -1407,7 +1407,7 @@ Partial Public Class ExportTaskPage
                         End If
                         writer.AppendRow(New Object() {String.Empty, MessageText.cmn(), YesNoText(CBool(library(MessageText.cmo())))}, False)
 
-                        Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.__n96f397fa6b31703baea07a75(library(MessageText.clv())))
+                        Dim contentTypeRows As DataRow() = contentTypes.Select(MessageText.cmp() & ValueFormatter.Quotes(library(MessageText.clv())))
 
                         If contentTypeRows.Length > 0 Then
                             writer.AppendRow(New Object() {MessageText.cmq(), MessageText.bfz()}, True)
@@ -1422,7 +1422,7 @@ Partial Public Class ExportTaskPage
                             Next
                         End If
 
-                        Dim columnRows As DataRow() = libraryColumns.Select(MessageText.cmp() & ValueFormatter.__n96f397fa6b31703baea07a75(library(MessageText.clv())))
+                        Dim columnRows As DataRow() = libraryColumns.Select(MessageText.cmp() & ValueFormatter.Quotes(library(MessageText.clv())))
 
                         If columnRows.Length > 0 Then
 

@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(createdDateValue);
+                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(createdDateValue);
                                     createdDate = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
@@ -608,7 +608,7 @@ namespace ListUpdaterEngine
                                 }
                                 catch(Exception ex)
                                 {
-                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(modifiedDateValue);
+                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.Quotes(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
                                     MetadataValidationMessage = kp(MetadataValidationMessage, modifiedDateError);

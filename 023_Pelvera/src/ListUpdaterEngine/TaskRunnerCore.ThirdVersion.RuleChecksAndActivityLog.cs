@@ -903,7 +903,7 @@ namespace ListUpdaterEngine
                                 // escaped, so the update keeps the current definition and only
                                 // changes the listed values.
                                 batch.Append((attribute.Name + u.vy()
-                                    + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(attribute.Value) + u.vz()));
+                                    + TextUtilities.__nf9f807550aebec68990221df.Quotes(attribute.Value) + u.vz()));
                             }
 
                             batch.Append(u.wa());

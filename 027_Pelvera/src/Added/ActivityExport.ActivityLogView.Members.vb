@@ -90,7 +90,7 @@ Namespace TextUtilities
     Partial Public NotInheritable Class FilterQuoter
         ' Quote: Added/TaskWizard.Pages.vb.
         Public Shared Function QuoteValue(ByVal value As Object) As String
-            Return __n96f397fa6b31703baea07a75(value)
+            Return Quotes(value)
         End Function
     End Class
 End Namespace

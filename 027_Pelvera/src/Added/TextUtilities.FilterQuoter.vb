@@ -9,7 +9,7 @@ Namespace TextUtilities
         Private Sub New()
         End Sub
 
-        Public Shared Function __n96f397fa6b31703baea07a75(ByVal value As Object) As String
+        Public Shared Function Quotes(ByVal value As Object) As String
             Return Pelvera.Windows.Application.Text.StringFormat.Quotes(value)
         End Function
     End Class

@@ -680,7 +680,7 @@ Public Class FileBrowserForm
                             addedCount += 1
 
                             ' Progress is added over total: the 3rd of 12 domains reports 25.
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
+                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
 
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), domainNode)
                         End If
@@ -750,7 +750,7 @@ Public Class FileBrowserForm
                             serverNode.Nodes.Add(Nothing, Strings2.dbd, Strings2.cyy, Strings2.cyy)
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
+                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), serverNode)
                         End If
                         If Not IsNothing(targetList) Then
@@ -817,7 +817,7 @@ Public Class FileBrowserForm
 
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
+                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), shareNode)
                         End If
                         If Not IsNothing(targetList) Then

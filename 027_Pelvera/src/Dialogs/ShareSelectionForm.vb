@@ -566,7 +566,7 @@ Public Class ShareSelectionForm
                             cNode.Nodes.Add(Nothing, Strings2.dbl, Strings2.cyy, Strings2.cyy)
                             itemCount += 1
                             ' "/" is floating division here, so the 3rd of 4 domains reports 75.
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(domainName) & Strings2.csv, (itemCount / totalItemCount * 100))
+                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, (itemCount / totalItemCount * 100))
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
 
                         End If
@@ -619,7 +619,7 @@ Public Class ShareSelectionForm
                             cNode.Tag = ""
                             cNode.Nodes.Add(Nothing, Strings2.dbd, Strings2.cyy, Strings2.cyy)
                             intTotalItems = intTotalItems + 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(servername) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
+                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(servername) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception
@@ -671,7 +671,7 @@ Public Class ShareSelectionForm
                             cNode.Tag = String.Format(Strings2.dbf, node.Text, Sharename)
                             cNode.Nodes.Add(Nothing, Strings2.dbg, Strings2.cyy, Strings2.cyy)
                             intTotalItems = intTotalItems + 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(Sharename) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
+                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(Sharename) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception

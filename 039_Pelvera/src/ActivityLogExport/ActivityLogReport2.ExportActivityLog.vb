@@ -159,12 +159,12 @@ Namespace ActivityLogExport
                                 activityLogWriter.AddRow(New Object() {CStr(recordExportid) & Strings2.hij(), exportSourceName, dstnlibrary, exportLibraryPairDr.Remarks}, True, False, False)
 
 
-                                Dim selectedJournalAssoc As DataRow() = libournalDt.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(id), Strings2.eev())
+                                Dim selectedJournalAssoc As DataRow() = libournalDt.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.Quotes(id), Strings2.eev())
 
                                 ' Destination content types are matched by the destination library
                                 ' name, while the external content types and fields above and
                                 ' below are matched by the pair's export index.
-                                Dim selectedContpeAssoc As DataRow() = listConTypeDt.[Select](Strings2.hil() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(dstnlibraryrow.Name), Strings2.eev())
+                                Dim selectedContpeAssoc As DataRow() = listConTypeDt.[Select](Strings2.hil() & RemotingHelpers.CsvFormatter.Quotes(dstnlibraryrow.Name), Strings2.eev())
 
                                 ' The content type section appears only when the pair has external
                                 ' content types. A destination content type with no external match
@@ -211,7 +211,7 @@ Namespace ActivityLogExport
                                     Next
                                 End If
 
-                                Dim selectedColumn As DataRow() = fieldDataTable.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(id), Strings2.hir())
+                                Dim selectedColumn As DataRow() = fieldDataTable.[Select](Strings2.hik() & RemotingHelpers.CsvFormatter.Quotes(id), Strings2.hir())
 
                                 Dim isReqHeaderWritten As Boolean = False
 

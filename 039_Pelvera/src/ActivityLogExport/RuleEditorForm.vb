@@ -690,20 +690,20 @@ Public Class RuleEditorForm
                     ' The three compound operators differ only in where Strings2.ess() goes around
                     ' the value in the internal text: after it for esq, before it for est, on both
                     ' sides for esu. The display text shows the bare value.
-                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue & Strings2.ess())
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.Quotes(columnValue & Strings2.ess())
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
                 ElseIf Me.OperatorCombo.Text = Strings2.est() Then
-                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(Strings2.ess() & columnValue)
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.Quotes(Strings2.ess() & columnValue)
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
                 ElseIf Me.OperatorCombo.Text = Strings2.esu() Then
-                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(Strings2.ess() & columnValue & Strings2.ess())
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.Quotes(Strings2.ess() & columnValue & Strings2.ess())
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
                 ElseIf Me.OperatorCombo.Text = Strings2.esv() Then
                     ' Strings2.esv() is the only operator InitializeCondtions offers when
                     ' bIncludeListId is set. Its internal text joins three conditions on the same
                     ' field key and starts with Strings2.esw() in place of Strings2.enn().
-                    columnInternalName = message & Strings2.esw() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(Strings2.esx() & columnValue & Strings2.esy()) & Strings2.esz() & fields.ToFieldKey() & Strings2.eta() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue) & Strings2.etb() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(Strings2.ess() & columnValue & Strings2.ess()) & Strings2.epo()
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnInternalName = message & Strings2.esw() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.Quotes(Strings2.esx() & columnValue & Strings2.esy()) & Strings2.esz() & fields.ToFieldKey() & Strings2.eta() & RemotingHelpers.CsvFormatter.Quotes(columnValue) & Strings2.etb() & fields.ToFieldKey() & Strings2.esr() & RemotingHelpers.CsvFormatter.Quotes(Strings2.ess() & columnValue & Strings2.ess()) & Strings2.epo()
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
 
                 ElseIf fields.DisplayName = Strings2.dih() Then
 
@@ -711,102 +711,102 @@ Public Class RuleEditorForm
                     ' the internal text only; the display text keeps the chosen name. A value
                     ' added to that list needs a branch here, or columnInternalName stays Nothing.
                     If columnValue = Strings2.eql() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(1200)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(1200)
                     ElseIf columnValue = Strings2.eqm() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(201)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(201)
                     ElseIf columnValue = Strings2.eqn() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(104)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(104)
                     ElseIf columnValue = Strings2.eqo() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(303)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(303)
                     ElseIf columnValue = Strings2.eqp() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(302)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(302)
                     ElseIf columnValue = Strings2.eqq() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(105)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(105)
                     ElseIf columnValue = Strings2.eqr() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(120)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(120)
                     ElseIf columnValue = Strings2.eqs() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(130)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(130)
                     ElseIf columnValue = Strings2.eqt() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(110)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(110)
                     ElseIf columnValue = Strings2.equ() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(204)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(204)
                     ElseIf columnValue = Strings2.eqv() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(108)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(108)
                     ElseIf columnValue = Strings2.eqj() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(101)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(101)
                     ElseIf columnValue = Strings2.eqw() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(106)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(106)
                     ElseIf columnValue = Strings2.eqx() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(150)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(150)
                     ElseIf columnValue = Strings2.eqy() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(100)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(100)
                     ElseIf columnValue = Strings2.eqz() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(212)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(212)
                     ElseIf columnValue = Strings2.etc() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(-1)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(-1)
                     ElseIf columnValue = Strings2.eqh() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(1100)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(1100)
                     ElseIf columnValue = Strings2.era() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(103)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(103)
                     ElseIf columnValue = Strings2.erb() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(114)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(114)
                     ElseIf columnValue = Strings2.erc() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(116)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(116)
                     ElseIf columnValue = Strings2.erd() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(207)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(207)
                     ElseIf columnValue = Strings2.ere() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(200)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(200)
                     ElseIf columnValue = Strings2.erf() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(202)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(202)
                     ElseIf columnValue = Strings2.etd() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(117)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(117)
                     ElseIf columnValue = Strings2.erg() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(109)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(109)
                     ElseIf columnValue = Strings2.erh() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(301)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(301)
                     ElseIf columnValue = Strings2.eqk() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(102)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(102)
                     ElseIf columnValue = Strings2.eri() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(107)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(107)
                     ElseIf columnValue = Strings2.erj() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(210)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(210)
                     ElseIf columnValue = Strings2.erk() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(211)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(211)
                     ElseIf columnValue = Strings2.ete() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(112)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(112)
                     ElseIf columnValue = Strings2.erl() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(119)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(119)
                     ElseIf columnValue = Strings2.erm() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(113)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(113)
                     ElseIf columnValue = Strings2.ern() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(111)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(111)
                     ElseIf columnValue = Strings2.etf() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(140)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(140)
                     ElseIf columnValue = Strings2.etg() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(118)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(118)
                     ElseIf columnValue = Strings2.ero() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(115)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(115)
                     End If
 
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
 
                 ElseIf fields.DisplayName = Strings2.eth() Then
 
                     ' Same mapping for the values of FillBaseTypeValues; keep the two lists in
                     ' step.
                     If columnValue = Strings2.eqv() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(3)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(3)
                     ElseIf columnValue = Strings2.eqh() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(5)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(5)
                     ElseIf columnValue = Strings2.eqi() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(0)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(0)
                     ElseIf columnValue = Strings2.eqj() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(1)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(1)
                     ElseIf columnValue = Strings2.eqk() Then
-                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(4)
+                        columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(4)
                     End If
 
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
 
                 ElseIf Me.OperatorCombo.Text = Strings2.epp() Then
                     ' The ten values come from OperatorCombo_SelectedIndexChanged, and each has
@@ -846,18 +846,18 @@ Public Class RuleEditorForm
                         columnValue &= Strings2.ett()
                     End If
 
-                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
 
                 ElseIf fields.DisplayName = Strings2.etu() Or fields.DataType = Strings2.ert() Or fields.DataType = Strings2.eru() Then
                     ' Values for these fields go into both texts unwrapped. Every other branch
                     ' passes the value through
-                    ' RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75.
+                    ' RemotingHelpers.CsvFormatter.Quotes.
                     columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & columnValue
                     columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & columnValue
                 Else
-                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
-                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(columnValue)
+                    columnInternalName = message & Strings2.enn() & fields.ToFieldKey() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
+                    columnDisplayName = message & Strings2.enn() & fields.ToString() & Strings2.esp() & Me.OperatorCombo.Text & Strings2.dqx() & RemotingHelpers.CsvFormatter.Quotes(columnValue)
                 End If
 
                 If advanceRule IsNot Nothing Then

@@ -2147,10 +2147,10 @@ Namespace ActivityLogExport
 
                     If siteDetails.SaveCredential Then
                         ' The user context name goes through
-                        ' CsvFormatter.__n96f397fa6b31703baea07a75 before being wrapped in hmc()
+                        ' CsvFormatter.Quotes before being wrapped in hmc()
                         ' and hmd(). The skip flag is False, so AppendRow's Replace calls then run
                         ' over the whole wrapped string.
-                        AppendRow(sitem, ExportWizard.Strings2.hmc() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(siteDetails.UserContextName) & ExportWizard.Strings2.hmd())
+                        AppendRow(sitem, ExportWizard.Strings2.hmc() & RemotingHelpers.CsvFormatter.Quotes(siteDetails.UserContextName) & ExportWizard.Strings2.hmd())
 
                     ElseIf siteDetails.UseCurrentlyLoggedOnUser Then
                         AppendRow(sitem, ExportWizard.Strings2.hme() & varTask.ScheduleSettings.UserName & ExportWizard.Strings2.hmf())
@@ -2168,7 +2168,7 @@ Namespace ActivityLogExport
                     AppendRow(sitem, ExportWizard.Strings2.fsi())
 
                 ElseIf siteDetails.SaveCredential Then
-                    AppendRow(sitem, ExportWizard.Strings2.hmc() & RemotingHelpers.CsvFormatter.__n96f397fa6b31703baea07a75(siteDetails.UserContextName) & ExportWizard.Strings2.hmd())
+                    AppendRow(sitem, ExportWizard.Strings2.hmc() & RemotingHelpers.CsvFormatter.Quotes(siteDetails.UserContextName) & ExportWizard.Strings2.hmd())
 
                 ElseIf varTask.SourceSite.UseCurrentlyLoggedOnUser Then
                     AppendRow(sitem, ExportWizard.Strings2.fsi())

@@ -5,7 +5,7 @@ Imports System.Runtime.CompilerServices
 
 Namespace RemotingHelpers
     Public NotInheritable Class CsvFormatter
-        Public Shared Function __n96f397fa6b31703baea07a75(ByVal value As Object) As String
+        Public Shared Function Quotes(ByVal value As Object) As String
             Return Pelvera.Windows.Application.Text.StringFormat.Quotes(value)
         End Function
     End Class

@@ -4,7 +4,7 @@ namespace ListValueSplitter
 {
     public static partial class CsvFormatter
     {
-        public static string __n96f397fa6b31703baea07a75(object value)
+        public static string Quotes(object value)
         {
             return Pelvera.Windows.Application.Text.StringFormat.Quotes(value);
         }

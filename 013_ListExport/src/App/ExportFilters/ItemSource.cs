@@ -339,12 +339,12 @@ namespace App.ExportFilters
                 {
                     if (dataTable.Columns.IndexOf(StringTable.Њ()) == -1)
                     {
-                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     else if (taskSettings.FileOptions.ExportPhysicalFile && dataTable.Columns.IndexOf(StringTable.Ќ()) == -1)
                     {
-                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     if (!failed)
@@ -403,12 +403,12 @@ namespace App.ExportFilters
                 {
                     if (dataTable.Columns.IndexOf(StringTable.Њ()) == -1)
                     {
-                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ћ() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     else if (taskSettings.FileOptions.ExportPhysicalFile && dataTable.Columns.IndexOf(StringTable.Ќ()) == -1)
                     {
-                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(filePath);
+                        message = StringTable.Ў() + CryptoHelper.FilterFormatter.Quotes(filePath);
                         failed = true;
                     }
                     if (!failed)

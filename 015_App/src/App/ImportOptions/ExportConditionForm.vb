@@ -669,119 +669,119 @@ Public Class ExportConditionForm
                     ' DecodeAt1798Len14 in place of the operator text. It puts GetTableText224
                     ' after, before, or on both sides of the value. The display rule keeps the
                     ' chosen operator and the plain value.
-                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue & StringTable.GetTableText224())
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.Quotes(fieldValue & StringTable.GetTableText224())
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
                 ElseIf OperatorCombo.Text = StringTable.DecodeAt1482Len18() Then
-                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.__n96f397fa6b31703baea07a75(StringTable.GetTableText224() & fieldValue)
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.Quotes(StringTable.GetTableText224() & fieldValue)
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
                 ElseIf OperatorCombo.Text = StringTable.DecodeAt1802Len8() Then
-                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.__n96f397fa6b31703baea07a75(StringTable.GetTableText224() & fieldValue & StringTable.GetTableText224())
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.Quotes(StringTable.GetTableText224() & fieldValue & StringTable.GetTableText224())
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
                 ElseIf OperatorCombo.Text = StringTable.GetTableText045() Then
                     ' Expands to three sub-conditions on the same internal name. The text ends
                     ' with the marker the close-bracket button appends, so AreBracketsBalanced
                     ' counts it and DeleteBracket(False) acts on it.
-                    internalRule = oper & StringTable.DecodeAt1142Len4() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.__n96f397fa6b31703baea07a75(StringTable.DecodeAt1062Len6() & fieldValue & StringTable.DecodeAt884Len6()) & StringTable.DecodeAt628Len8() & selectedField.GetInternalName() & StringTable.DecodeAt51842Len6() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue) & StringTable.DecodeAt626Len10() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.__n96f397fa6b31703baea07a75(StringTable.GetTableText224() & fieldValue & StringTable.GetTableText224()) & StringTable.DecodeAt428Len2()
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    internalRule = oper & StringTable.DecodeAt1142Len4() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.Quotes(StringTable.DecodeAt1062Len6() & fieldValue & StringTable.DecodeAt884Len6()) & StringTable.DecodeAt628Len8() & selectedField.GetInternalName() & StringTable.DecodeAt51842Len6() & ServerNameFormatter.Quotes(fieldValue) & StringTable.DecodeAt626Len10() & selectedField.GetInternalName() & StringTable.DecodeAt1798Len14() & ServerNameFormatter.Quotes(StringTable.GetTableText224() & fieldValue & StringTable.GetTableText224()) & StringTable.DecodeAt428Len2()
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
                 ElseIf selectedField._displayName = StringTable.DecodeAt16198Len18() Then
                     ' Each template name from ShowListTemplateValues maps to a fixed number in the
                     ' internal rule, while the display rule keeps the name. Matching is by text,
                     ' so the sorted order of ValueCombo does not affect the mapping.
                     If fieldValue = StringTable.DecodeAt16376Len22() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(1200)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(1200)
                     ElseIf fieldValue = StringTable.DecodeAt15672Len28() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(201)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(201)
                     ElseIf fieldValue = StringTable.DecodeAt15088Len26() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(104)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(104)
                     ElseIf fieldValue = StringTable.DecodeAt29314Len20() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(303)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(303)
                     ElseIf fieldValue = StringTable.DecodeAt14698Len16() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(302)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(302)
                     ElseIf fieldValue = StringTable.DecodeAt62660Len16() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(105)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(105)
                     ElseIf fieldValue = StringTable.DecodeAt14290Len20() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(120)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(120)
                     ElseIf fieldValue = StringTable.DecodeAt14010Len46() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(130)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(130)
                     ElseIf fieldValue = StringTable.DecodeAt13318Len22() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(110)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(110)
                     ElseIf fieldValue = StringTable.DecodeAt12986Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(204)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(204)
                     ElseIf fieldValue = StringTable.DecodeAt12402Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(108)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(108)
                     ElseIf fieldValue = StringTable.DecodeAt12090Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(101)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(101)
                     ElseIf fieldValue = StringTable.DecodeAt11714Len16() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(106)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(106)
                     ElseIf fieldValue = StringTable.DecodeAt11438Len26() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(150)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(150)
                     ElseIf fieldValue = StringTable.DecodeAt10526Len22() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(100)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(100)
                     ElseIf fieldValue = StringTable.DecodeAt10312Len34() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(212)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(212)
                     ElseIf fieldValue = StringTable.DecodeAt9644Len24() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(-1)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(-1)
                     ElseIf fieldValue = StringTable.DecodeAt9292Len28() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(1100)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(1100)
                     ElseIf fieldValue = StringTable.DecodeAt8838Len10() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(103)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(103)
                     ElseIf fieldValue = StringTable.DecodeAt8570Len42() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(114)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(114)
                     ElseIf fieldValue = StringTable.DecodeAt8126Len38() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(116)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(116)
                     ElseIf fieldValue = StringTable.DecodeAt7246Len36() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(207)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(207)
                     ElseIf fieldValue = StringTable.DecodeAt6224Len16() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(200)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(200)
                     ElseIf fieldValue = StringTable.DecodeAt5886Len34() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(202)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(202)
                     ElseIf fieldValue = StringTable.DecodeAt5286Len34() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(117)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(117)
                     ElseIf fieldValue = StringTable.DecodeAt4628Len30() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(109)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(109)
                     ElseIf fieldValue = StringTable.DecodeAt4022Len10() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(301)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(301)
                     ElseIf fieldValue = StringTable.DecodeAt3962Len12() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(102)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(102)
                     ElseIf fieldValue = StringTable.DecodeAt3820Len10() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(107)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(107)
                     ElseIf fieldValue = StringTable.DecodeAt3664Len30() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(210)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(210)
                     ElseIf fieldValue = StringTable.DecodeAt51010Len46() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(211)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(211)
                     ElseIf fieldValue = StringTable.DecodeAt50386Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(112)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(112)
                     ElseIf fieldValue = StringTable.DecodeAt2408Len34() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(119)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(119)
                     ElseIf fieldValue = StringTable.DecodeAt48948Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(113)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(113)
                     ElseIf fieldValue = StringTable.DecodeAt1554Len42() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(111)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(111)
                     ElseIf fieldValue = StringTable.DecodeAt890Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(140)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(140)
                     ElseIf fieldValue = StringTable.DecodeAt548Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(118)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(118)
                     ElseIf fieldValue = StringTable.DecodeAt74Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(115)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(115)
                     End If
 
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
 
                 ElseIf selectedField._displayName = StringTable.eqi() Then
                     ' Uses the same scheme for the values offered by ShowBaseTypeValues, mapped to
                     ' small numbers.
                     If fieldValue = StringTable.DecodeAt12402Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(3)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(3)
                     ElseIf fieldValue = StringTable.DecodeAt9292Len28() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(5)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(5)
                     ElseIf fieldValue = StringTable.epq() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(0)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(0)
                     ElseIf fieldValue = StringTable.DecodeAt12090Len32() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(1)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(1)
                     ElseIf fieldValue = StringTable.DecodeAt3962Len12() Then
-                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(4)
+                        internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(4)
                     End If
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
                 ElseIf OperatorCombo.Text = StringTable.DecodeAt398Len14() Then
                     If ValueCombo.Text = StringTable.DecodeAt27944Len18() Or ValueCombo.Text = StringTable.DecodeAt27348Len20() Or ValueCombo.Text = StringTable.epe() Or ValueCombo.Text = StringTable.epg() Or ValueCombo.Text = StringTable.DecodeAt26442Len22() Or ValueCombo.Text = StringTable.epf() Then
                         ' The lookup operator writes the field's display name (ToString) into the
@@ -828,12 +828,12 @@ Public Class ExportConditionForm
                         fieldValue = fieldValue + StringTable.eqs()
                     End If
 
-                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
 
                 Else
-                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
-                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.__n96f397fa6b31703baea07a75(fieldValue)
+                    internalRule = oper & StringTable.GetTableText202() & selectedField.GetInternalName() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
+                    displayRule = oper & StringTable.GetTableText202() & selectedField.ToString() & StringTable.DecodeAt394Len4() & OperatorCombo.Text & StringTable.DecodeAt80Len2() & ServerNameFormatter.Quotes(fieldValue)
                 End If
 
                 If userPickerRule IsNot Nothing Then

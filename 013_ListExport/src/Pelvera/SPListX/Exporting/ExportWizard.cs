@@ -406,7 +406,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.Ϊ() +
-                                 TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.AllKeywords) + b.ar.Ϋ());
+                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.AllKeywords) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrEmpty(searchRule.ExactPhrase))
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
                     // The exact phrase is passed through two helpers, the inner sfiqp first and
                     // then the outer one, in that order.
                     query.Append(b.ar.ά() +
-                             TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(TextUtilities.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
+                             TextUtilities.__nf9f807550aebec68990221df.Quotes(TextUtilities.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrWhiteSpace(searchRule.AnyKeyword))
@@ -471,7 +471,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     query.Append(b.ar.α() +
-                                 TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
+                                 TextUtilities.__nf9f807550aebec68990221df.Quotes(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
                 }
 
                 //// Construction of Refine by site property and DocumentType
@@ -493,7 +493,7 @@ namespace Pelvera.SPListX.Exporting
                 if (!string.IsNullOrEmpty(searchRule.scope) && ValidateSearchScope())
                 {
                     query.Append(b.ar.β() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(b.ar.γ()) +
-                                 b.ar.δ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(selectedScope) +
+                                 b.ar.δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(selectedScope) +
                                  b.ar.Ϋ());
                 }
             } catch (System.Exception whileConstructingQueryError)
@@ -736,11 +736,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (string.IsNullOrWhiteSpace(qurey))
                             {
-                                qurey = b.ar.Δ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = b.ar.Δ() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
-                                qurey += b.ar.Ε() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey += b.ar.Ε() + TextUtilities.__nf9f807550aebec68990221df.Quotes(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                         }
 

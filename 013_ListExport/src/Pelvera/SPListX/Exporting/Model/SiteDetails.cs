@@ -80,7 +80,7 @@ namespace Pelvera.SPListX.Exporting.Model
 
                 {
 
-                    return ListExport.StringTable.ReadStringAt39892Len8() + CryptoHelper.FilterFormatter.__n96f397fa6b31703baea07a75(domainUserName) + ListExport.StringTable.ReadStringAt4558Len22();
+                    return ListExport.StringTable.ReadStringAt39892Len8() + CryptoHelper.FilterFormatter.Quotes(domainUserName) + ListExport.StringTable.ReadStringAt4558Len22();
 
                 }
 
