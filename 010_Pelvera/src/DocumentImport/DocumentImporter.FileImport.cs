@@ -649,7 +649,7 @@ namespace DocumentImport
                                                     {
                                                         this.ResultNumber = 2;
 
-                                                        if (AppConfig2.__n092b58ae8835945738faf618() == ResourceStrings.ª())
+                                                        if (AppConfig2.GetTaskType() == ResourceStrings.ª())
                                                         {
                                                             this.fb = ResourceStrings.cri();
                                                         }
@@ -664,7 +664,7 @@ namespace DocumentImport
                                                         return false;
                                                     }
                                                 case ImportOptions.CheckedOutUserOptions.Overwrite:
-                                                    if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
+                                                    if (AppConfig2.GetTaskType() != ResourceStrings.ª())
                                                     {
                                                         this.ResultNumber = 3;
                                                         this.fb = ResourceStrings.crj();
@@ -683,7 +683,7 @@ namespace DocumentImport
                                                         return false;
                                                     }
                                                     SourceFileData.ResetStatus();
-                                                    if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
+                                                    if (AppConfig2.GetTaskType() != ResourceStrings.ª())
                                                     {
                                                         this.ResultNumber = 1;
                                                         this.fb = ResourceStrings.crh();
@@ -695,7 +695,7 @@ namespace DocumentImport
                                         }
                                         else
                                         {
-                                            if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
+                                            if (AppConfig2.GetTaskType() != ResourceStrings.ª())
                                             {
                                                 this.ResultNumber = 1;
                                                 this.fb = ResourceStrings.crh();
@@ -717,7 +717,7 @@ namespace DocumentImport
                                 {
                                     if (!SourceFileData.IsCheckedOut)
                                     {
-                                        if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
+                                        if (AppConfig2.GetTaskType() != ResourceStrings.ª())
                                         {
                                             this.ResultNumber = 1;
                                             this.fb = ResourceStrings.crh();
@@ -731,7 +731,7 @@ namespace DocumentImport
                                                 {
                                                     this.ResultNumber = 2;
 
-                                                    if (AppConfig2.__n092b58ae8835945738faf618() == ResourceStrings.ª())
+                                                    if (AppConfig2.GetTaskType() == ResourceStrings.ª())
                                                     {
                                                         this.fb = ResourceStrings.cri();
                                                     }
@@ -747,7 +747,7 @@ namespace DocumentImport
                                                     return false;
                                                 }
                                             case ImportOptions.CheckedOutUserOptions.Overwrite:
-                                                if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
+                                                if (AppConfig2.GetTaskType() != ResourceStrings.ª())
                                                 {
                                                     this.ResultNumber = 3;
                                                     this.fb = ResourceStrings.crj();
@@ -764,7 +764,7 @@ namespace DocumentImport
                                                     return false;
                                                 }
                                                 SourceFileData.ResetStatus();
-                                                if (AppConfig2.__n092b58ae8835945738faf618() != ResourceStrings.ª())
+                                                if (AppConfig2.GetTaskType() != ResourceStrings.ª())
                                                 {
                                                     this.ResultNumber = 1;
                                                     this.fb = ResourceStrings.crh();

@@ -295,9 +295,9 @@ namespace MetadataImport
 					// checks below only need the columns, and the row count comes from the
 					// separate scalar query further down.
 					objAdapter.Fill(1, 1, m_objMetadataTable);
-					if(__n092b58ae8835945738faf618() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
+					if(GetTaskType() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
 					{
-						if(__n092b58ae8835945738faf618() == ResourceStrings.azn())
+						if(GetTaskType() == ResourceStrings.azn())
 						{
 							if(agr)
 							{
@@ -320,7 +320,7 @@ namespace MetadataImport
 					else
 					{
 						DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,ResourceStrings.azp());
-						string strSourceType = __n092b58ae8835945738faf618();
+						string strSourceType = GetTaskType();
 						if(strSourceType == ResourceStrings.ayu())
 						{
 							if(m_objMetadataTable.Columns.Count == 1)
@@ -444,9 +444,9 @@ namespace MetadataImport
 					m_objMetadataTable				= new System.Data.DataTable();
 					objAdapter.Fill(m_objMetadataTable);
 					
-					if(__n092b58ae8835945738faf618() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
+					if(GetTaskType() != ResourceStrings.ª() && m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) == -1)
 					{
-						if(__n092b58ae8835945738faf618() == ResourceStrings.azn())
+						if(GetTaskType() == ResourceStrings.azn())
 						{
 							if(agr)
 							{
@@ -468,7 +468,7 @@ namespace MetadataImport
 					}
 					else
 					{
-						string strSourceType = __n092b58ae8835945738faf618();
+						string strSourceType = GetTaskType();
 						if(strSourceType == ResourceStrings.ayu())
 						{
 								if(m_objMetadataTable.Columns.Count == 1)
@@ -577,7 +577,7 @@ namespace MetadataImport
 			{
 				return false;
 			}
-			if(__n092b58ae8835945738faf618() == ResourceStrings.ayu())
+			if(GetTaskType() == ResourceStrings.ayu())
 			{
 				this.Exporter.dej		= __n935c461d61014fb1406ceab9();
 				this.Exporter.aip();
@@ -629,7 +629,7 @@ namespace MetadataImport
 			// apply to azn and ª, and a missing destination column is reported only for ª.
 			if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqi()) != -1)
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.ayu() || __n092b58ae8835945738faf618() == ResourceStrings.azn())
+				if(GetTaskType() == ResourceStrings.ayu() || GetTaskType() == ResourceStrings.azn())
 				{
 					strPath1Exists		= ResourceStrings.azp();
 					
@@ -643,7 +643,7 @@ namespace MetadataImport
 			}
 			else
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.ayu() || __n092b58ae8835945738faf618() == ResourceStrings.azn())
+				if(GetTaskType() == ResourceStrings.ayu() || GetTaskType() == ResourceStrings.azn())
 				{
 					strPath1Exists		= ResourceStrings.azr();						
 					strPath1Validate	= strPath1Validate + ResourceStrings.Ө();
@@ -651,7 +651,7 @@ namespace MetadataImport
 			}
 			if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqj()) != -1)
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.azn() || __n092b58ae8835945738faf618() == ResourceStrings.ª())
+				if(GetTaskType() == ResourceStrings.azn() || GetTaskType() == ResourceStrings.ª())
 				{
 					strDestinationPath1Exists				= strDestinationPath1Exists + (strDestinationPath1Exists.Trim() != "" ? ResourceStrings.ϋ() : "");
 					strDestinationPath1Exists		= strDestinationPath1Exists	+ ResourceStrings.azs();
@@ -664,7 +664,7 @@ namespace MetadataImport
 			}
 			else
 			{
-				if(__n092b58ae8835945738faf618() == ResourceStrings.ª())
+				if(GetTaskType() == ResourceStrings.ª())
 				{
 					strDestinationPath1Exists				= strDestinationPath1Exists + (strDestinationPath1Exists.Trim() != "" ? ResourceStrings.ϋ() : "");
 					strDestinationPath1Exists		= strDestinationPath1Exists	+ ResourceStrings.azu();						
@@ -696,9 +696,9 @@ namespace MetadataImport
 		{
 			// Each branch returns early when its key value is empty, which leaves dej unset and
 			// skips JBM4O.
-			m_objExporter		= new JobExporter(__n092b58ae8835945738faf618());
+			m_objExporter		= new JobExporter(GetTaskType());
 
-			string strSourceType = __n092b58ae8835945738faf618();
+			string strSourceType = GetTaskType();
 			if(strSourceType == ResourceStrings.ayu())
 			{
 					if(PF7lmZ() == "")
@@ -740,7 +740,7 @@ namespace MetadataImport
 		}
 		public void CreateFileWriter()
 		{
-			m_objOutputWriter = new ExportFileHandler(__n092b58ae8835945738faf618());
+			m_objOutputWriter = new ExportFileHandler(GetTaskType());
 
 			// With CopyFilesOnSave on, dcc stays unset and JBM4O is not called. Save sets dcc
 			// itself before calling adk.
@@ -753,7 +753,7 @@ namespace MetadataImport
 		}
 		public void CreateDataWriter()
 		{
-			m_objArchive = new DataWriter(__n092b58ae8835945738faf618());
+			m_objArchive = new DataWriter(GetTaskType());
 
 			// With CopyFilesOnSave on, dfq stays unset and JBM4O is not called. Save sets dfq
 			// itself before calling apj.

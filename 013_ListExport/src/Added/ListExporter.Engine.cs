@@ -135,7 +135,7 @@ namespace ListExport
         /// <summary>Takes the task's source and file and folder name limits into the engine's fields.</summary>
         private void setExportConfigDetails()
         {
-            ZLQ3L = _taskoptions.__n092b58ae8835945738faf618();
+            ZLQ3L = _taskoptions.GetTaskType();
             exportSourceType = ZLQ3L;
             _SPList = ZLQ3L;
             hh = _taskoptions.Destination;

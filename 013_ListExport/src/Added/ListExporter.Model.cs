@@ -555,7 +555,7 @@ namespace ListExport
 
         // ---- TaskSettings ----
         /// <summary>The kind of source the task exports (list, search, batch sheet).</summary>
-        public static string __n092b58ae8835945738faf618(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
+        public static string GetTaskType(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
         public static string GetListType(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetExportMode(); }
         public static string GetProfileName(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetTaskName(); }
         public static string PF7lmZ(this Pelvera.SPListX.Exporting.Model.TaskSettings settings) { return settings.GetTaskName(); }

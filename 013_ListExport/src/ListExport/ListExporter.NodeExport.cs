@@ -629,7 +629,7 @@ namespace ListExport
                     {
                         // An unrecognised object type is recorded as an item row with code -3,
                         // except in the ReadStringAt758Len8 mode, where no row is written.
-                        if (ExportSettings.__n092b58ae8835945738faf618() != StringTable.ReadStringAt758Len8())
+                        if (ExportSettings.GetTaskType() != StringTable.ReadStringAt758Len8())
                         {
                             ResultNumber = -3;
                             du = StringTable.ReadText233();

@@ -108,7 +108,7 @@ namespace ListExport
             this.SaveDataSetFile();
             // A total of -1 means the count is not yet known.
             this.totalCount = -1;
-            if (_exportSettings.__n092b58ae8835945738faf618() == StringTable.ReadStringAt758Len8() && _exportSettings.SearchOptions.SearchBy == Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+            if (_exportSettings.GetTaskType() == StringTable.ReadStringAt758Len8() && _exportSettings.SearchOptions.SearchBy == Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
                 this.totalSelectedItems = _exportSettings.SearchItems.GetTotalRowCount();
             else
                 this.totalSelectedItems = _exportSettings.ExportItems.GetTotalRowCount();

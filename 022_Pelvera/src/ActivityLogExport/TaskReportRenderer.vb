@@ -711,7 +711,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
 
                     ' The title is written only for this task kind. For any other kind the section
                     ' opens directly with the table.
-                    If objTasksettings.__n092b58ae8835945738faf618() = FormulaStrings.cha() Then
+                    If objTasksettings.GetTaskType() = FormulaStrings.cha() Then
                         WriteSectionTitle(FormulaStrings.cfh())
                     End If
 
@@ -741,7 +741,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
                 Try
                     StartSection()
 
-                    If objTasksettings.__n092b58ae8835945738faf618() = FormulaStrings.cha() Then
+                    If objTasksettings.GetTaskType() = FormulaStrings.cha() Then
                         WriteSectionTitle(FormulaStrings.cfj())
                     End If
 

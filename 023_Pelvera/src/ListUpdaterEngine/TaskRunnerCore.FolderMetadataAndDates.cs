@@ -59,7 +59,7 @@ namespace ListUpdaterEngine
 			// run.
 			if (gz != ItemActionOptions.Delete)
 			{
-				if (gn.__n092b58ae8835945738faf618() == b.y.Ћ())
+				if (gn.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(e);
 				}

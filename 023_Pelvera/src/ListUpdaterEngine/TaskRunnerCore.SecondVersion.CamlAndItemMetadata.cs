@@ -535,7 +535,7 @@ namespace ListUpdaterEngine
 			// apply to them.
 			if (this.gx != TaskRunnerCore.ItemActionOptions.Delete && this.gx != TaskRunnerCore.ItemActionOptions.DeleteAll)
 			{
-				if (this.gl.__n092b58ae8835945738faf618() == a.y.ώ())
+				if (this.gl.GetTaskType() == a.y.ώ())
 				{
 					this.Hd6Am(item, false);
 				}

@@ -63,7 +63,7 @@ namespace ListUpdaterEngine
             {
                 // In the other mode the content type settings are first copied from cz into gl,
                 // and nothing is applied when cz is null.
-                if ((this.gl.__n092b58ae8835945738faf618() == a.y.ώ()))
+                if ((this.gl.GetTaskType() == a.y.ώ()))
                 {
                     this.Hd6Am(e);
                 }

@@ -785,7 +785,7 @@ namespace ListUpdaterEngine
 			// above.
 			if (gz != ItemActionOptions.Delete && gz != ItemActionOptions.DeleteAll)
 			{
-				if (gn.__n092b58ae8835945738faf618() == b.y.Ћ())
+				if (gn.GetTaskType() == b.y.Ћ())
 				{
 					Hd6Am(spFile, false);
 				}

@@ -69,7 +69,7 @@ namespace ListUpdaterEngine
 
             // In this mode the settings already in fl are used as they stand. In other modes dv's
             // settings are first copied into fl, and the step is skipped when dv is null.
-            if (fl.__n092b58ae8835945738faf618() == u.º())
+            if (fl.GetTaskType() == u.º())
             {
                 Hd6Am(file);
             }
@@ -306,7 +306,7 @@ namespace ListUpdaterEngine
                 return;
             }
 
-            if (fl.__n092b58ae8835945738faf618() == u.º())
+            if (fl.GetTaskType() == u.º())
             {
                 Hd6Am(item, false);
             }

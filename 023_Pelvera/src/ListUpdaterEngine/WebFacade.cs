@@ -96,7 +96,7 @@ namespace ListUpdaterEngine
                 // Under the 2013 template the version table is built straight away; under any
                 // other template it is built only when a remote event supplies the folder
                 // content-type settings.
-                if (_MdRule.__n092b58ae8835945738faf618() == TemplateVersionSettings.SharePoint2013)
+                if (_MdRule.GetTaskType() == TemplateVersionSettings.SharePoint2013)
                 {
                     if (isFolder)
                     {

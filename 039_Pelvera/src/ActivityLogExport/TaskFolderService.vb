@@ -126,7 +126,7 @@ Public Class TaskFolderService
                Try
                   lTask = TaskSettings.__n7c6805c69d6f2747d1d935f8(fileName, columnMappingFilePath)
 
-                  columnMappingFilePath = lTask.__n092b58ae8835945738faf618()
+                  columnMappingFilePath = lTask.GetTaskType()
 
                   If (String.Compare(lTask.ItemOptions.ReferenceTemplateName, taskName, True, CultureInfo.InvariantCulture) = 0) Then
                      HasReferenceTemplate = True
@@ -165,7 +165,7 @@ Public Class TaskFolderService
    End Function
 
    ''' <summary>
-   ''' Maps a task folder name to its __n092b58ae8835945738faf618 value. Only tasks whose value
+   ''' Maps a task folder name to its GetTaskType value. Only tasks whose value
    ''' equals eia or ªΕ, ignoring case, are included. Returns an empty map when the folder is
    ''' missing, and a partial map if listing fails.
    ''' </summary>
@@ -192,7 +192,7 @@ Public Class TaskFolderService
 
                Try
                   lTask = TaskSettings.__n7c6805c69d6f2747d1d935f8(fileName, columnMappingFilePath)
-                  columnMappingFilePath = lTask.__n092b58ae8835945738faf618()
+                  columnMappingFilePath = lTask.GetTaskType()
                   If String.Equals(columnMappingFilePath, Strings2.eia(), StringComparison.InvariantCultureIgnoreCase) Or String.Equals(columnMappingFilePath, Strings2.ªΕ(), StringComparison.InvariantCultureIgnoreCase) Then
                      ' Folder names from one listing are distinct, so Add never sees a duplicate
                      ' key here.
@@ -260,7 +260,7 @@ Public Class TaskFolderService
                lTaskExists = False
                Try
                   lTask = TaskSettings.__n7c6805c69d6f2747d1d935f8(fileName, columnMappingFilePath)
-                  columnMappingFilePath = lTask.__n092b58ae8835945738faf618()
+                  columnMappingFilePath = lTask.GetTaskType()
 
                   ' Tasks with no value here are skipped, whatever their template fields hold.
                   If Not String.IsNullOrEmpty(columnMappingFilePath) Then

@@ -141,11 +141,11 @@ Namespace ActivityLogExport
                     ' the credentials section and the Select below; all other tasks get the long
                     ' list of per-option sections. AppendBatchOptions and AppendVersionOptions
                     ' repeat the test internally, so their output follows the same split.
-                    If varTask.__n092b58ae8835945738faf618().Contains(ExportWizard.Strings2.dql()) Then
+                    If varTask.GetTaskType().Contains(ExportWizard.Strings2.dql()) Then
                         AppendBulkSiteCredentials(varTask)
                     End If
 
-                    If Not varTask.__n092b58ae8835945738faf618().Contains(ExportWizard.Strings2.dql()) Then
+                    If Not varTask.GetTaskType().Contains(ExportWizard.Strings2.dql()) Then
                         AppendSiteStructureInfo(varTask)
 
                         AppendWebPageOptions(varTask)
@@ -165,7 +165,7 @@ Namespace ActivityLogExport
 
                         ' Folder options are written only for the ªΕ() task type; the other
                         ' non-bulk types skip this section.
-                        If varTask.__n092b58ae8835945738faf618() = ExportWizard.Strings2.ªΕ() Then
+                        If varTask.GetTaskType() = ExportWizard.Strings2.ªΕ() Then
                             AppendFolderOptions(varTask)
                         End If
 
@@ -362,7 +362,7 @@ Namespace ActivityLogExport
         End Sub
 
         Private Sub AppendSiteDetails(ByVal varTask As TaskSettings)
-            If varTask.__n092b58ae8835945738faf618() = ExportWizard.Strings2.eia() Then
+            If varTask.GetTaskType() = ExportWizard.Strings2.eia() Then
 
                 Try
                     BeginSection()
@@ -400,7 +400,7 @@ Namespace ActivityLogExport
         End Sub
 
         Private Sub AppendSiteDetailsSection(ByVal varTask As TaskSettings)
-            If varTask.__n092b58ae8835945738faf618() = ExportWizard.Strings2.eia() Then
+            If varTask.GetTaskType() = ExportWizard.Strings2.eia() Then
                 Try
                     BeginSection()
                     AppendSectionTitle(ExportWizard.Strings2.hvm())
@@ -433,7 +433,7 @@ Namespace ActivityLogExport
 
             ' Or evaluates both operands. The section applies to the ªΕ() type and to every bulk
             ' type.
-            If varTask.__n092b58ae8835945738faf618() = ExportWizard.Strings2.ªΕ() Or varTask.__n092b58ae8835945738faf618().Contains(ExportWizard.Strings2.dql()) Then
+            If varTask.GetTaskType() = ExportWizard.Strings2.ªΕ() Or varTask.GetTaskType().Contains(ExportWizard.Strings2.dql()) Then
 
                 Dim strbatchfile As String = varTask.BatchOptions.BatchFileName
 
@@ -452,12 +452,12 @@ Namespace ActivityLogExport
                         ' Credential rows here belong only to the ªΕ() type. Bulk tasks get the
                         ' server and port rows instead, and their credentials come from
                         ' AppendBulkSiteCredentials.
-                        If varTask.__n092b58ae8835945738faf618() = ExportWizard.Strings2.ªΕ() Then
+                        If varTask.GetTaskType() = ExportWizard.Strings2.ªΕ() Then
                             AppendCredentialRow(ExportWizard.Strings2.hos(), varTask.SourceSite, varTask)
                             AppendCredentialRow(ExportWizard.Strings2.hot(), varTask.DestinationSite, varTask)
                         End If
 
-                        If varTask.__n092b58ae8835945738faf618().Contains(ExportWizard.Strings2.dql()) Then
+                        If varTask.GetTaskType().Contains(ExportWizard.Strings2.dql()) Then
                             ' These values go through AppendRow's Replace calls, so each must be
                             ' non-Nothing. A Nothing value throws, the Catch logs it and the
                             ' remaining rows are skipped, while the table and section are still
@@ -1568,7 +1568,7 @@ Namespace ActivityLogExport
                 ' This test mirrors the one in AppendTaskDetails. Non-bulk tasks report
                 ' FileOptions.VersionType and bulk tasks report BulkExportVersion.option. An
                 ' unlisted value leaves the section with its title only.
-                If Not varTask.__n092b58ae8835945738faf618().Contains(ExportWizard.Strings2.dql()) Then
+                If Not varTask.GetTaskType().Contains(ExportWizard.Strings2.dql()) Then
 
                     Select Case varTask.FileOptions.VersionType
                         Case Model.FileOptions.ExportVersionType.ExportAllAvailableVersion
@@ -1656,7 +1656,7 @@ Namespace ActivityLogExport
                     BeginSection()
                     AppendSectionTitle(ExportWizard.Strings2.ddz())
                     BeginTable()
-                    Dim strTaskType As String = varTask.__n092b58ae8835945738faf618()
+                    Dim strTaskType As String = varTask.GetTaskType()
 
                     If strTaskType = ExportWizard.Strings2.eia() Then
                         AppendRow(ExportWizard.Strings2.hoy(), ExportWizard.Strings2.hoz())
@@ -1692,7 +1692,7 @@ Namespace ActivityLogExport
             Try
                 ' The caller reaches this method only for mTaskType values other than ftn() and
                 ' ftm(). This check repeats that test against the loaded task's own type.
-                If Not (varTask.__n092b58ae8835945738faf618().Equals(ExportWizard.Strings2.ftn()) Or varTask.__n092b58ae8835945738faf618().Equals(ExportWizard.Strings2.ftm())) Then
+                If Not (varTask.GetTaskType().Equals(ExportWizard.Strings2.ftn()) Or varTask.GetTaskType().Equals(ExportWizard.Strings2.ftm())) Then
                     BeginSection()
                     AppendSectionTitle(ExportWizard.Strings2.hbi())
 
@@ -1825,7 +1825,7 @@ Namespace ActivityLogExport
         ''' skip AppendRow and its Replace calls.
         ''' </summary>
         Private Sub AppendSiteStructureInfo(ByVal varTask As TaskSettings)
-            If varTask.__n092b58ae8835945738faf618() = ExportWizard.Strings2.eia() Then
+            If varTask.GetTaskType() = ExportWizard.Strings2.eia() Then
 
                 Try
                     BeginSection()

@@ -67,7 +67,7 @@ Public Module TaskBaseHashedNames
 
     ''' <summary>The task's type, which the page searches for the task kinds it treats apart.</summary>
     <Extension()>
-    Public Function __n092b58ae8835945738faf618(ByVal task As TaskBase) As String
+    Public Function GetTaskType(ByVal task As TaskBase) As String
         Return task.TaskType
     End Function
 

@@ -51,11 +51,11 @@ Namespace ExportWizard
 
         Public Sub PopulateFromTask()
             ' handle the display and load logic here
-            If currentTask.__n092b58ae8835945738faf618().Contains(Strings2.dql()) Then
+            If currentTask.GetTaskType().Contains(Strings2.dql()) Then
                 ' ContinueWithWarningsCheck is hidden on every path here. Only the outer Else also
                 ' unchecks it. With retry option "no", both schedule radios and the settings group
                 ' are disabled, which leaves only a manual run.
-                If Not (currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Or currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ftn())) Then
+                If Not (currentTask.GetTaskType().Contains(Strings2.ftm()) Or currentTask.GetTaskType().Contains(Strings2.ftn())) Then
                     Me.ContinueWithWarningsCheck.Visible = False
                     If (currentTask.retry.[option] = Pelvera.XPlica.Exporting.Model.RetrySettings.retry.no) Then
                         Me.NoScheduleRadio.Enabled = False
@@ -196,8 +196,8 @@ Namespace ExportWizard
                 End If
             End If
 
-            If (currentTask.__n092b58ae8835945738faf618().Contains(Strings2.eia()) Or _
-                currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ªΕ())) Then
+            If (currentTask.GetTaskType().Contains(Strings2.eia()) Or _
+                currentTask.GetTaskType().Contains(Strings2.ªΕ())) Then
                 currentTask.Metadata.DoesContinueWithWarnings = False
             Else
                 currentTask.Metadata.DoesContinueWithWarnings = Me.ContinueWithWarningsCheck.Checked
@@ -208,8 +208,8 @@ Namespace ExportWizard
         Public Sub StoreSettings()
             ' Set before SaveSchedule, which copies PF7lmZ() into ScheduleTaskName.
             currentTask.SetTaskName(Me.TaskNameTextBox.Text.Trim)
-            If currentTask.__n092b58ae8835945738faf618().Contains(Strings2.eia()) Or _
-                currentTask.__n092b58ae8835945738faf618().Contains(Strings2.ªΕ()) Then
+            If currentTask.GetTaskType().Contains(Strings2.eia()) Or _
+                currentTask.GetTaskType().Contains(Strings2.ªΕ()) Then
                 currentTask.Metadata.DoesContinueWithWarnings = False
             Else
                 currentTask.Metadata.DoesContinueWithWarnings = Me.ContinueWithWarningsCheck.Checked

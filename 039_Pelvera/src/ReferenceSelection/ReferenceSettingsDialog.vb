@@ -194,7 +194,7 @@ Partial Public Class ReferenceSettingsDialog
 
         ' In batch mode the per-list option is hidden and the batch file controls are enabled.
         ' Outside batch mode the saved option decides which panel shows.
-        Dim batchReferenceOption As Boolean = (DirectCast(Me.settings, TaskBase).__n092b58ae8835945738faf618() = ResourceStrings.baj())
+        Dim batchReferenceOption As Boolean = (DirectCast(Me.settings, TaskBase).GetTaskType() = ResourceStrings.baj())
 
         Me.BatchFileLabel.Enabled = batchReferenceOption
         Me.LoadButton.Enabled = batchReferenceOption

@@ -89,7 +89,7 @@ namespace ExportContracts
         }
 
         /// <summary>The task type.</summary>
-        protected string __n092b58ae8835945738faf618()
+        protected string GetTaskType()
         {
             return TaskType;
         }

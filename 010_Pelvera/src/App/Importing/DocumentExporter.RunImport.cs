@@ -176,7 +176,7 @@ namespace App.Importing
                               }
                               // Under the һ mode the row number i is reported as the progress
                               // value. Otherwise the call passes 0 with the Migration state.
-                              if (FormatSource.__n092b58ae8835945738faf618() == ImportMessages.һ())
+                              if (FormatSource.GetTaskType() == ImportMessages.һ())
                               {
                                   if (this.Iok3gZ)
                                   {

@@ -491,7 +491,7 @@ namespace App.Models
                         // Hidden. With the flag set, everything except bkv, bsp, bsq and bst is
                         // hidden. Without it, only cvy, cvz, cur and cwa are hidden. The
                         // comparison uses the untrimmed header.
-                        if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bhd() || base.__n092b58ae8835945738faf618() == Messages.bov() || base.__n092b58ae8835945738faf618() == Messages.bow())
+                        if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bhd() || base.GetTaskType() == Messages.bov() || base.GetTaskType() == Messages.bow())
                         {
                             if (base.__nccce10372b1a008d6c86f717())
                             {
@@ -525,7 +525,7 @@ namespace App.Models
             {
                 // The bkv column is required for every task type except bfo. bfo requires bsp
                 // instead, checked below.
-                if (base.__n092b58ae8835945738faf618() != Messages.bfo() && batchTable.Columns.IndexOf(Messages.bkv()) == -1)
+                if (base.GetTaskType() != Messages.bfo() && batchTable.Columns.IndexOf(Messages.bkv()) == -1)
                 {
                     hasError = true;
                     errorMessage = Messages.cwc();
@@ -533,7 +533,7 @@ namespace App.Models
                 else
                 {
                     DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cwd());
-                    string taskType = base.__n092b58ae8835945738faf618();
+                    string taskType = base.GetTaskType();
                     if (taskType != null)
                     {
                         if (taskType == Messages.bke() || taskType == Messages.bkf())
@@ -654,7 +654,7 @@ namespace App.Models
             if (!hasError && metadataTable != null)
             {
                 // Same rule as the batch file: bkv is required except for bfo, which needs bsp.
-                if (base.__n092b58ae8835945738faf618() != Messages.bfo() && metadataTable.Columns.IndexOf(Messages.bkv()) == -1)
+                if (base.GetTaskType() != Messages.bfo() && metadataTable.Columns.IndexOf(Messages.bkv()) == -1)
                 {
                     errorMessage = Messages.cvo();
                     hasError = true;
@@ -662,7 +662,7 @@ namespace App.Models
                 else
                 {
                     DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
-                    string taskType = base.__n092b58ae8835945738faf618();
+                    string taskType = base.GetTaskType();
                     if (taskType != null)
                     {
                         // For bks, bke, bhd and bkf a metadata file with a single column is
@@ -962,7 +962,7 @@ namespace App.Models
         /// </summary>
         public void InitializeMetadataLoader()
         {
-            loader = new global::Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
+            loader = new global::Export.Data.MetadataWriter(base.GetTaskType());
             loader.dhu = base.__n935c461d61014fb1406ceab9();
             loader.dht = this;
             if (!IsPagedRead)
@@ -988,7 +988,7 @@ namespace App.Models
         /// </summary>
         public void InitializeMetadataWriter()
         {
-            metadataWriter = new MetadataWriter(base.__n092b58ae8835945738faf618(), ConfigFilePath, base.PF7lmZ(), AuxiliaryFilePath);
+            metadataWriter = new MetadataWriter(base.GetTaskType(), ConfigFilePath, base.PF7lmZ(), AuxiliaryFilePath);
             metadataWriter.JBM4O();
         }
 
@@ -1655,7 +1655,7 @@ namespace App.Models
                         {
                             column = new DataColumn();
                             column.ColumnName = header.Trim();
-                            if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bov() || base.__n092b58ae8835945738faf618() == Messages.bow() || base.__n092b58ae8835945738faf618() == Messages.bhd())
+                            if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bov() || base.GetTaskType() == Messages.bow() || base.GetTaskType() == Messages.bhd())
                             {
                                 // Columns are marked Hidden only for multi-row pages. A single-row
                                 // read keeps every column visible.
@@ -2537,7 +2537,7 @@ namespace App.Models
                         // The shown lines of the task file are parsed with the same separator as
                         // the batch and metadata files.
                         values = GetEntityValues(line);
-                        if ((values != null && base.__n092b58ae8835945738faf618() == Messages.bke()) || base.__n092b58ae8835945738faf618() == Messages.bkf())
+                        if ((values != null && base.GetTaskType() == Messages.bke()) || base.GetTaskType() == Messages.bkf())
                         {
                             // Each cached entry keeps columns 0, 9, 10 and 11, keyed by column 1
                             // as an int. A row needs at least 12 values. Shorter rows, non-numeric

@@ -268,9 +268,9 @@ namespace App.Models
 					// Every mode except bfo needs the bkv column. In bke mode the message depends
 					// on checkDestinationPath. Later checks overwrite str, so only the last
 					// failing check's message is thrown.
-					if (base.__n092b58ae8835945738faf618() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
+					if (base.GetTaskType() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
 					{
-						if (base.__n092b58ae8835945738faf618() != Messages.bke())
+						if (base.GetTaskType() != Messages.bke())
 						{
 							str = Messages.cvo();
 							flag = true;
@@ -290,7 +290,7 @@ namespace App.Models
 					{
 						DocumentImport.AppContext.ActivityLog.UpdateTaskActivity(TaskActivityType.PathFieldCheck, Messages.cvp());
 						string text;
-						if ((text = base.__n092b58ae8835945738faf618()) != null)
+						if ((text = base.GetTaskType()) != null)
 						{
 							if (text == Messages.bks())
 							{
@@ -417,9 +417,9 @@ namespace App.Models
 					oleDbDataAdapter = new OleDbDataAdapter(string.Format(Messages.bld(), h), stringBuilder.ToString());
 					this.metadata = new DataTable();
 					oleDbDataAdapter.Fill(this.metadata);
-					if (base.__n092b58ae8835945738faf618() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
+					if (base.GetTaskType() != Messages.bfo() && this.metadata.Columns.IndexOf(Messages.bkv()) == -1)
 					{
-						if (base.__n092b58ae8835945738faf618() != Messages.bke())
+						if (base.GetTaskType() != Messages.bke())
 						{
 							text = Messages.cvo();
 							flag = true;
@@ -438,7 +438,7 @@ namespace App.Models
 					else
 					{
 						string text2;
-						if ((text2 = base.__n092b58ae8835945738faf618()) != null)
+						if ((text2 = base.GetTaskType()) != null)
 						{
 							if (text2 == Messages.bks())
 							{
@@ -570,7 +570,7 @@ namespace App.Models
 				bool result = false;
 				return result;
 			}
-			if (base.__n092b58ae8835945738faf618() == Messages.bks())
+			if (base.GetTaskType() == Messages.bks())
 			{
 				this.Job.dhu = base.__n935c461d61014fb1406ceab9();
 				this.Job.hw();
@@ -590,7 +590,7 @@ namespace App.Models
 			string str4 = "";
 			if (this.metadata.Columns.IndexOf(Messages.bkv()) != -1)
 			{
-				if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bke())
+				if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bke())
 				{
 					str = Messages.cvp();
 					if (this.metadata.Columns[Messages.bkv()].DataType != typeof(string))
@@ -599,14 +599,14 @@ namespace App.Models
 					}
 				}
 			}
-			else if (base.__n092b58ae8835945738faf618() == Messages.bks() || base.__n092b58ae8835945738faf618() == Messages.bke())
+			else if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bke())
 			{
 				str = Messages.cxg();
 				str2 += Messages.bgg();
 			}
 			if (this.metadata.Columns.IndexOf(Messages.bsp()) != -1)
 			{
-				if (base.__n092b58ae8835945738faf618() == Messages.bke() || base.__n092b58ae8835945738faf618() == Messages.bfo() || base.__n092b58ae8835945738faf618() == Messages.bfw())
+				if (base.GetTaskType() == Messages.bke() || base.GetTaskType() == Messages.bfo() || base.GetTaskType() == Messages.bfw())
 				{
 					str3 += ((str3.Trim() != "") ? Messages.bou() : "");
 					str3 += Messages.cvt();
@@ -617,7 +617,7 @@ namespace App.Models
 					}
 				}
 			}
-			else if (base.__n092b58ae8835945738faf618() == Messages.bfo())
+			else if (base.GetTaskType() == Messages.bfo())
 			{
 				str3 += ((str3.Trim() != "") ? Messages.bou() : "");
 				str3 += Messages.cxi();
@@ -643,9 +643,9 @@ namespace App.Models
 		/// </summary>
 		public void InitializeJob()
 		{
-			this.job = new global::Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
+			this.job = new global::Export.Data.MetadataWriter(base.GetTaskType());
 			string text;
-			if ((text = base.__n092b58ae8835945738faf618()) != null)
+			if ((text = base.GetTaskType()) != null)
 			{
 				if (!(text == Messages.bks()))
 				{

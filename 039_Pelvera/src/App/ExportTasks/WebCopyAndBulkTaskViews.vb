@@ -447,7 +447,7 @@ Namespace App.ExportTasks
                 PageOrder.AddLast(Strings2.hbo())
 
                 ' Contains here is a substring test on the returned string.
-                If Not Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftn()) Then
+                If Not Me.m_taskSettings.GetTaskType().Contains(Strings2.ftn()) Then
 
                     PageOrder.AddLast(Strings2.hbk())
 
@@ -455,7 +455,7 @@ Namespace App.ExportTasks
 
                 PageOrder.AddLast(Strings2.hbg())
 
-                If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Then
+                If Me.m_taskSettings.GetTaskType().Contains(Strings2.ftm()) Then
 
                     PageOrder.AddLast(Strings2.hbj())
 
@@ -466,7 +466,7 @@ Namespace App.ExportTasks
             PageOrder.AddLast(Strings2.hbh())
 
             ' hbl and hbi are always added together and in this order.
-            If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvc()) Or Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvd()) Then
+            If Me.m_taskSettings.GetTaskType().Contains(Strings2.gvc()) Or Me.m_taskSettings.GetTaskType().Contains(Strings2.gvd()) Then
 
                 PageOrder.AddLast(Strings2.hbl())
                 PageOrder.AddLast(Strings2.hbi())
@@ -603,7 +603,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Protected Overrides Sub Validate()
 
-            If Me.m_taskSettings.__n092b58ae8835945738faf618() <> Strings2.ftn() Then
+            If Me.m_taskSettings.GetTaskType() <> Strings2.ftn() Then
 
                 If Me.m_taskSettings.BulkGeneralSettings.[option] = BulkGeneralSettings.IncludeDescendants.Specify Then
 
@@ -619,7 +619,7 @@ Namespace App.ExportTasks
                     ' and none of the following inserts find their anchor.
                     Me.InsertViewAfter(Strings2.hbk(), Strings2.hbg())
 
-                    If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Then
+                    If Me.m_taskSettings.GetTaskType().Contains(Strings2.ftm()) Then
 
                         ' Worked example: [hba, hbp, hbo, hbk, fyc] becomes [hba, hbp, hbo, hbk,
                         ' hbg, hbj, hbh, fyc]. Pages already present keep their place, so hbh

@@ -366,7 +366,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (hw.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFilePath))
                                         {
                                             {
-                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, hw.__n092b58ae8835945738faf618());
+                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, hw.GetTaskType());
                                                 ph(list);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
@@ -384,7 +384,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // CreateNew fails if the file already exists. That
                                                 // failure is caught below, and its message ends up
                                                 // in iq.
-                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.__n092b58ae8835945738faf618());
+                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.GetTaskType());
                                                 // A new file restarts both row counters at 1.
                                                 MetadataFileWriter.bqx = 1;
                                                 resumeRowNumber = 1;

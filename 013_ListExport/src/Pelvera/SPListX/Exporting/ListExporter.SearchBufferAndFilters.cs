@@ -306,7 +306,7 @@ namespace Pelvera.SPListX.Exporting
             // Browse-mode search reads its rows from SearchItems; everything else reads from
             // ExportItems. The export loop must use the same source, which it decides with the
             // same test.
-            if ((fz.__n092b58ae8835945738faf618() == b.ar.bam()) && (fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode))
+            if ((fz.GetTaskType() == b.ar.bam()) && (fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode))
             {
                 fn = fz.SearchItems.GetTotalRowCount();
             }
@@ -416,7 +416,7 @@ namespace Pelvera.SPListX.Exporting
                     //Getting List
                     try
                     {
-                        if ((fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode) && fz.__n092b58ae8835945738faf618() == b.ar.bam())
+                        if ((fz.SearchOptions.SearchBy == SearchOptions.SearchOptionsType.BrowseMode) && fz.GetTaskType() == b.ar.bam())
                         {
                             // Reading a single row at index iResultIndex keeps only one result in
                             // memory at a time. A read failure leaves the row null and that index
@@ -486,11 +486,11 @@ namespace Pelvera.SPListX.Exporting
 
                         string webTemplate = null;
 
-                        if (fz.__n092b58ae8835945738faf618() == b.ar.aap())
+                        if (fz.GetTaskType() == b.ar.aap())
                         {
                             webTemplate = (DBNull.Value.Equals(searchResultRow[b.ar.ajd()])) ? string.Empty : searchResultRow[b.ar.ajd()].ToString();
                         }
-                        else if (fz.__n092b58ae8835945738faf618() == b.ar.aaq())
+                        else if (fz.GetTaskType() == b.ar.aaq())
                         {
                             // For the aaq export type, the path's suffix picks the template. The
                             // path is also cut back to its last vp separator, so it names the

@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting
                         else
                         { mh = ExportResult.Complete; }
                     }
-                    else if (hw.__n092b58ae8835945738faf618() != bg.aex())
+                    else if (hw.GetTaskType() != bg.aex())
                     {
                         ResultNumber = -3;
                         kx = bg.bao();

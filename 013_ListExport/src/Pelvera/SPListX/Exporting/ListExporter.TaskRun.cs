@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
                             // message is stored in gl.
                             if (fz.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFileNameWithPath))
                             {
-                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.GetTaskType());
                                 ke(eListManager);
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
@@ -811,7 +811,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.metadataFileName, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.GetTaskType());
                                 MetadataFileWriter.azn = 1;
                                 resumeRowNumber = 1;
                                 ke(eListManager);

@@ -308,7 +308,7 @@ Friend Class ContentTypePage
     ''' every mode.
     ''' </summary>
     Private Sub InitializeContentPane()
-        Dim objectName As String = DirectCast(Me.taskSettings, Pelvera.XPlica.TaskBase).__n092b58ae8835945738faf618()
+        Dim objectName As String = DirectCast(Me.taskSettings, Pelvera.XPlica.TaskBase).GetTaskType()
         Me.FolderModeCombo.Items.Clear()
         Me.FolderModeCombo.Items.Add(ResourceStrings.byk())
         Me.FolderModeCombo.Items.Add(ResourceStrings.byl())

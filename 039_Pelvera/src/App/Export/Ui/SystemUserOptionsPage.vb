@@ -64,7 +64,7 @@ Friend Class SystemUserOptionsPage
         Try
             lookup = taskSettings.Lookup
             metadata = taskSettings.Metadata
-            If (taskSettings.__n092b58ae8835945738faf618() = ResourceStrings.bac()) Then
+            If (taskSettings.GetTaskType() = ResourceStrings.bac()) Then
                 isLocked = True
                 FolderOptionsPanel.Enabled = Not isLocked
                 FileOptionsPanel.Enabled = Not isLocked
@@ -84,7 +84,7 @@ Friend Class SystemUserOptionsPage
             ' For these task types the file created-by box is disabled and keeps its current
             ' checked state instead of the saved flag. The option switch below can still uncheck
             ' it or set its mode combo.
-            If (taskSettings.__n092b58ae8835945738faf618() = ResourceStrings.bbz()) Or (taskSettings.__n092b58ae8835945738faf618() = ResourceStrings.bca()) Then
+            If (taskSettings.GetTaskType() = ResourceStrings.bbz()) Or (taskSettings.GetTaskType() = ResourceStrings.bca()) Then
                 ImportFileCreatedByCheck.Enabled = False
             Else
                 ImportFileCreatedByCheck.Checked = metadata.ImportFileCreatedBy
@@ -612,7 +612,7 @@ Friend Class SystemUserOptionsPage
     ''' the lists free of duplicates.
     ''' </summary>
     Private Sub PopulateOptionCombos()
-        Dim _tasktype As String = taskSettings.__n092b58ae8835945738faf618()
+        Dim _tasktype As String = taskSettings.GetTaskType()
 
         FolderCreatedByCombo.Items.Clear()
         FolderCreatedByCombo.Items.Add(ResourceStrings.bbp())

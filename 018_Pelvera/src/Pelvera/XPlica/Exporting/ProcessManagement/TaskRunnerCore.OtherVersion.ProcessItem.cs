@@ -382,7 +382,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// </summary>
         void LoadReferenceXml(string sxRefXMLPath) {
             try {
-                if (sMigrationSettings.__n092b58ae8835945738faf618() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxjdZ) {
+                if (sMigrationSettings.GetTaskType() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxjdZ) {
                     if (System.IO.File.Exists(sxRefXMLPath)) {
                         sxRefDataSet = new System.Data.DataSet();
                         sxRefDataSet.ReadXml(sxRefXMLPath);

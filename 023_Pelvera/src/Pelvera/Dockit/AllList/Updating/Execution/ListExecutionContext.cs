@@ -467,7 +467,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         {
             // Only when the setting equals this value is a column limited to the configured file
             // metadata columns. In every other case each column counts as file metadata.
-            if (taskSettings.__n092b58ae8835945738faf618() == a.y.ώ())
+            if (taskSettings.GetTaskType() == a.y.ώ())
             {
                 foreach (FileMetadata item in taskSettings.FileMetadataColumns)
                 {
@@ -495,7 +495,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         {
             // This mirrors IsFileMetadataColumn. Outside the restricted setting, every column also
             // counts as folder metadata.
-            if (taskSettings.__n092b58ae8835945738faf618() == a.y.ώ())
+            if (taskSettings.GetTaskType() == a.y.ώ())
             {
                 foreach (FolderMetadata item in taskSettings.FolderMetadataColumns)
                 {
