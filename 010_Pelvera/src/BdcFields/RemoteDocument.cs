@@ -277,7 +277,7 @@ namespace BdcFields
             else if (String.Compare(ResourceStrings.asl(), fieldKey, true, CultureInfo.InvariantCulture) == 0)
                 fieldKey = ResourceStrings.asm();
 
-            fieldKey = ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(fieldKey);
+            fieldKey = ListValueSplitter.FieldNameEncoder.EncodeFieldName(fieldKey);
             // Hidden fields are tagged 'R' and all other fields 'W'. The tag becomes the second
             // letter of the formatted entry.
             accessMode = (field.IsHidden == true) ? 'R' : 'W';
@@ -715,7 +715,7 @@ namespace BdcFields
                     {
                         value = ResourceStrings.asb() + displayValue;
 
-                        string parameterKey = ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.BdcParameter);
+                        string parameterKey = ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.BdcParameter);
                         metadata.Set(parameterKey, value);
                         // value is set to null here so that, unless some entry matches the field's
                         // default value, the final write is skipped. Only the parameter entry then
@@ -858,8 +858,8 @@ namespace BdcFields
                                         // and its ResolvedValue name, each with the asb prefix.
                                         // The generic write at the end of the method then also
                                         // stores value under fieldKey.
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntry);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntry);
                                     }
                                     catch (Exception ex)
                                     {
@@ -923,8 +923,8 @@ namespace BdcFields
                                         if (termId == -1 && !unresolvedFields.Contains(field))
                                             unresolvedFields.Add(field);
 
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntry);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntry);
                                     }
                                     catch (Exception ex)
                                     {
@@ -1040,8 +1040,8 @@ namespace BdcFields
                                         // unresolved.
                                         if (termId == -1 && !unresolvedFields.Contains(field))
                                             unresolvedFields.Add(field);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntries);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntries);
                                     }
                                     catch (Exception ex)
                                     {
@@ -1120,8 +1120,8 @@ namespace BdcFields
 
                                         if (termId == -1 && !unresolvedFields.Contains(field))
                                             unresolvedFields.Add(field);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                        metadata.Set(ListValueSplitter.FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), resolvedEntries);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                        metadata.Set(ListValueSplitter.FieldNameEncoder.EncodeFieldName(field.ResolvedValue), resolvedEntries);
                                     }
                                     catch (Exception ex)
                                     {

@@ -370,7 +370,7 @@ namespace BdcFields
                 propertyName = ResourceStrings.asm();
             }
 
-            propertyName = FieldNameEncoder.__nf642d4821b67aa20eb580cb8(propertyName);
+            propertyName = FieldNameEncoder.EncodeFieldName(propertyName);
 
             // Hidden fields are stored with the read flag 'R' and all others with 'W'. This flag
             // is the only place a field's visibility affects the saved property.
@@ -874,7 +874,7 @@ namespace BdcFields
                     {
                         value = ResourceStrings.asb() + displayValue;
 
-                        string parameterKey = FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.BdcParameter);
+                        string parameterKey = FieldNameEncoder.EncodeFieldName(field.BdcParameter);
 
                         properties.Set(parameterKey, value);
                         // The resolved value now lives under the parameter key. Clearing value
@@ -1010,8 +1010,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {
@@ -1073,8 +1073,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {
@@ -1185,8 +1185,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {
@@ -1265,8 +1265,8 @@ namespace BdcFields
                                     {
                                         unresolvedFields.Add(field);
                                     }
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.Name), prefixedValue);
-                                    properties.Set(FieldNameEncoder.__nf642d4821b67aa20eb580cb8(field.ResolvedValue), labelValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.Name), prefixedValue);
+                                    properties.Set(FieldNameEncoder.EncodeFieldName(field.ResolvedValue), labelValue);
                                 }
                                 catch (Exception setError)
                                 {

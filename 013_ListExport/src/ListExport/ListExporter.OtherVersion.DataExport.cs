@@ -128,9 +128,9 @@ namespace ListExport
 
                     // The options lookup key is the normalized column name, not the internal name,
                     // so both the ContainsKey and the read must use the same normalization.
-                    if (options != null && options.ContainsKey(FieldNameResolver.FieldNameNormalizer.__nf642d4821b67aa20eb580cb8(fieldSetting.e3qLTZ)))
+                    if (options != null && options.ContainsKey(FieldNameResolver.FieldNameNormalizer.EncodeFieldName(fieldSetting.e3qLTZ)))
                     {
-                        value = options[FieldNameResolver.FieldNameNormalizer.__nf642d4821b67aa20eb580cb8(fieldSetting.e3qLTZ)];
+                        value = options[FieldNameResolver.FieldNameNormalizer.EncodeFieldName(fieldSetting.e3qLTZ)];
 
                         // The raw option value is stored first, so if any formatting below fails
                         // the unformatted value is still exported.

@@ -208,7 +208,7 @@ namespace ListValueSplitter
     {
         /// <summary>A field's name as the server keys its values: the internal form of the name, each character a name
         /// can't hold written as _xHHHH_ ("Doc Type" gives Doc_x0020_Type).</summary>
-        public static string __nf642d4821b67aa20eb580cb8(string fieldName)
+        public static string EncodeFieldName(string fieldName)
         {
             return System.Xml.XmlConvert.EncodeName(fieldName);
         }

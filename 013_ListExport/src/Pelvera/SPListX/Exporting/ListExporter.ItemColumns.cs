@@ -360,11 +360,11 @@ namespace Pelvera.SPListX.Exporting
 						continue;
 					}
 					// Property keys are the column's e3qLTZ name after encoding through
-					// __nf642d4821b67aa20eb580cb8, so the lookup and the read below must use the
+					// EncodeFieldName, so the lookup and the read below must use the
 					// same encoded key.
-					if (properties != null && properties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(column.e3qLTZ)))
+					if (properties != null && properties.ContainsKey(TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)))
 					{
-						obj = properties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(column.e3qLTZ)];
+						obj = properties[TextUtilities.__n66bd94bb5555c071efd6c080.EncodeFieldName(column.e3qLTZ)];
 						column.wu = obj;
 						try
 						{
