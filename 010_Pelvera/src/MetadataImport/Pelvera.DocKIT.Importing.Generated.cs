@@ -270,7 +270,7 @@ namespace MetadataImport
 			{
 				strError			= ResourceStrings.azz();
 				blnHasErrorOccured	= true;
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
 			}
 			else
 			{
@@ -319,7 +319,7 @@ namespace MetadataImport
 					}
 					else
 					{
-						DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,ResourceStrings.azp());
+						DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,ResourceStrings.azp());
 						string strSourceType = GetTaskType();
 						if(strSourceType == ResourceStrings.ayu())
 						{
@@ -342,11 +342,11 @@ namespace MetadataImport
 									{
 										strError			= ResourceStrings.baj();
 										blnHasErrorOccured	= true;
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
 									}
 									else
 									{
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
 									}
 							}
 						}
@@ -356,11 +356,11 @@ namespace MetadataImport
 								{
 									strError			= ResourceStrings.bag();
 									blnHasErrorOccured	= true;
-									DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
+									DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
 								}
 								else
 								{
-									DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
+									DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
 								}
 						}
 						LogMetadataChecks();
@@ -431,7 +431,7 @@ namespace MetadataImport
 			{
 				strError			= ResourceStrings.azz();
 				blnHasErrorOccured	= true;
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
 			}
 			else
 			{
@@ -490,11 +490,11 @@ namespace MetadataImport
 									{
 										strError			= ResourceStrings.bae();
 										blnHasErrorOccured	= true;
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.baf());
 									}
 									else
 									{
-										DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
+										DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.azs());
 									}									
 								}
 						}
@@ -504,7 +504,7 @@ namespace MetadataImport
 								{
 									strError			= ResourceStrings.bag();
 									blnHasErrorOccured	= true;
-									DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
+									DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,ResourceStrings.bah());
 								}
 						}
 						LogMetadataChecks(); 
@@ -673,23 +673,23 @@ namespace MetadataImport
 			}
 			
 			/* Log Metadata source file path-related activities. */
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,strPath1Exists);
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck,strPath1Exists);
 			// An empty validation text is replaced with azv so this log entry is never blank.
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldValidate,strPath1Validate == ""?ResourceStrings.azv() : strPath1Validate); 
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldValidate,strPath1Validate == ""?ResourceStrings.azv() : strPath1Validate); 
 
 			/* Log Destination path-related activities. */
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,strDestinationPath1Exists); 
-			DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldValidate,strDestinationPath1Validate == ""?ResourceStrings.azv() : strDestinationPath1Validate); 
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck,strDestinationPath1Exists); 
+			DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldValidate,strDestinationPath1Validate == ""?ResourceStrings.azv() : strDestinationPath1Validate); 
 			
 			/* Field existence check. */
 			if(m_objMetadataTable.Columns.Count == 1)
 			{
 				// Column count is 1 which means only Path is available in metadata source file.
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azw());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azw());
 			}
 			else
 			{
-				DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azv());
+				DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields,ResourceStrings.azv());
 			}
 		}
 		public void CreateExporter()
@@ -800,7 +800,7 @@ namespace MetadataImport
 				{
 					strError			= string.Format(ResourceStrings.ayn(),MetadataFilePath);
 					blnHasErrorOccured	= true;
-					DocumentImport.ProcessHost.ActivityLog.__n1ab9e8b358e9a744d7fe272f(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
+					DocumentImport.ProcessHost.ActivityLog.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist,ResourceStrings.ayo());
 				}
 				else
 				{

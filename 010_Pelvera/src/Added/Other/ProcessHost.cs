@@ -24,11 +24,6 @@ namespace DocumentImport
         {
             UpdateTaskActivity(activityName, activityValue);
         }
-
-        public void __n1ab9e8b358e9a744d7fe272f(TaskActivityType activityName, string activityValue)
-        {
-            UpdateTaskActivity(activityName, activityValue);
-        }
     }
 
     public static class ProcessHost
