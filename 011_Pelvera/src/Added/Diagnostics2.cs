@@ -25,7 +25,6 @@ namespace Diagnostics2
         public static PelveraLogging::Logging.ILogWriter CurrentInstance() => GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetTraceManager() => GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetActiveLogWriter() => GetLogger();
-        public static void __n280f089b980c4d8c15c495e0(Action action) => Trace(action);
 
         /// <summary>Runs the action only while tracing is on.</summary>
         public static void Trace(Action action)

@@ -17,6 +17,6 @@ namespace Diagnostics2
         /// <summary>Runs a logging action only while tracing is on.</summary>
         public static void Post(Action action) => LogHost.Trace(action);
         public static void Enqueue(Action action) => LogHost.Trace(action);
-        public static void __n280f089b980c4d8c15c495e0(Action action) => LogHost.Trace(action);
+        public static void Trace(Action action) => LogHost.Trace(action);
     }
 }

@@ -258,7 +258,7 @@ namespace ExportTasks
             {
                 // The verbose log lines are wrapped in lambdas, so their strings are only built if
                 // the logger chooses to run them.
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
                     () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
@@ -291,7 +291,7 @@ namespace ExportTasks
                     return;
                 }
             
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
                     () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
@@ -311,7 +311,7 @@ namespace ExportTasks
                 // shorter rootWeb makes Substring throw, which lands in the general catch below.
                 string relativeFolderUrl = rootWeb.Substring(parentWeb.Length).Trim(new char[] { '/' });
                 
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
                     () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
@@ -356,7 +356,7 @@ namespace ExportTasks
                     columnDirectory = webDirectory;
                 }
 
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
                     () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (
@@ -398,7 +398,7 @@ namespace ExportTasks
                     ? baseFolder
                     : System.IO.Path.Combine(baseFolder, webDirectory);
                 
-                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                Diagnostics2.DiagnosticLogger.Trace
                 (
                     () => Diagnostics2.DiagnosticLogger.GetActiveLogWriter().WriteLine
                     (

@@ -16,7 +16,7 @@ namespace App.Helpers
             if (element.HasAttribute(attributeName))
                 return element.Attributes[attributeName].Value;
 
-            LogHost.__n280f089b980c4d8c15c495e0(()
+            LogHost.Trace(()
                 => LogHost.GetActiveLogWriter().WriteWarning(
                     Guid.Empty,
                     ResourceStrings.eze(),

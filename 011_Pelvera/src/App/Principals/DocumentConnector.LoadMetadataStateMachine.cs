@@ -185,7 +185,7 @@ namespace App.Principals
                                                 if (itemMatcher.matchedItem == null)
                                                 {
                                                     Diagnostics2.LogHost
-                                                       .__n280f089b980c4d8c15c495e0(itemMatcher.WarnMissingTitle);
+                                                       .Trace(itemMatcher.WarnMissingTitle);
                                                     continue;
                                                 }
 
@@ -195,7 +195,7 @@ namespace App.Principals
                                                 if (itemMap.ContainsKey(itemMatcher.matchedItem))
                                                 {
                                                     Diagnostics2.LogHost
-                                                       .__n280f089b980c4d8c15c495e0(itemMatcher.WarnDuplicateTitle);
+                                                       .Trace(itemMatcher.WarnDuplicateTitle);
                                                     continue;
                                                 }
 

@@ -112,7 +112,7 @@ namespace App.Principals
                     return false;
                 }
 
-                LogHost.__n280f089b980c4d8c15c495e0(new Action(urlLogger.LogUrl));
+                LogHost.Trace(new Action(urlLogger.LogUrl));
                 // JSON is attempted only when the body starts and ends with the expected markers.
                 // Any other body goes straight to XML.
                 if (urlLogger.url.StartsWith(ResourceStrings.fnq()) && urlLogger.url.EndsWith(ResourceStrings.fnr()))

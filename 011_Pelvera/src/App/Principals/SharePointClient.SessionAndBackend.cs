@@ -152,7 +152,7 @@ namespace App.Principals
                     // only logged, and BaseAddress is not rewritten to match.
                     if (Session.BaseAddress != new Uri(Web.Url))
                     {
-                        LogHost.__n280f089b980c4d8c15c495e0(new Action(ReportBaseAddressChange));
+                        LogHost.Trace(new Action(ReportBaseAddressChange));
                     }
 
                     Lists = new SiteAdminManager(Session);
@@ -247,7 +247,7 @@ namespace App.Principals
                                     string body = await response.Content.ReadAsStringAsync();
                                     warning.ResponseBody = body;
 
-                                    LogHost.__n280f089b980c4d8c15c495e0(new Action(warning.LogFetchWarning));
+                                    LogHost.Trace(new Action(warning.LogFetchWarning));
                                 }
 
                                 // An unsupported content type is treated like a failed request and
@@ -368,7 +368,7 @@ namespace App.Principals
                                     string body = await response.Content.ReadAsStringAsync();
                                     holder.WarningDetail = body;
 
-                                    LogHost.__n280f089b980c4d8c15c495e0(new Action(holder.LogWarning));
+                                    LogHost.Trace(new Action(holder.LogWarning));
                                 }
 
                                 // Unlike GetWebAsync, the parent step also runs after a supported
@@ -412,7 +412,7 @@ namespace App.Principals
                     {
                         var closure = new LogClosure();
                         closure.Message = content.Headers.ContentType?.MediaType;
-                        LogHost.__n280f089b980c4d8c15c495e0(new Action(closure.WriteMessage));
+                        LogHost.Trace(new Action(closure.WriteMessage));
 
                         if (!string.IsNullOrWhiteSpace(closure.Message))
                         {
