@@ -228,7 +228,7 @@ namespace DocumentImport
                     // bfw and bfo. A null or unlisted task type leaves both values unchanged.
                     if (taskType == Resources.Messages.bks() || taskType == Resources.Messages.bhd())
                     {
-                        ImportSettings.dlc = ImportSettings.__n935c461d61014fb1406ceab9();
+                        ImportSettings.dlc = ImportSettings.GetTaskName();
                     }
                     else if (taskType == Resources.Messages.bov() || taskType == Resources.Messages.bow())
                     {

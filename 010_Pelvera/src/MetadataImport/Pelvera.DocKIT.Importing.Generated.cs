@@ -579,7 +579,7 @@ namespace MetadataImport
 			}
 			if(GetTaskType() == ResourceStrings.ayu())
 			{
-				this.Exporter.dej		= __n935c461d61014fb1406ceab9();
+				this.Exporter.dej		= GetTaskName();
 				this.Exporter.aip();
 			}
 			if(HasChanges)
@@ -704,7 +704,7 @@ namespace MetadataImport
 					if(PF7lmZ() == "")
 						return;
 
-					m_objExporter.dej			= __n935c461d61014fb1406ceab9();
+					m_objExporter.dej			= GetTaskName();
 			}
 			else if(strSourceType == ResourceStrings.azn())
 			{

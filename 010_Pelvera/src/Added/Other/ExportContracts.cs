@@ -95,7 +95,7 @@ namespace ExportContracts
         }
 
         /// <summary>The task name, which identifies the task.</summary>
-        protected string __n935c461d61014fb1406ceab9()
+        protected string GetTaskName()
         {
             return TaskName;
         }

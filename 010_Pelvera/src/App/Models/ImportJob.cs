@@ -963,7 +963,7 @@ namespace App.Models
         public void InitializeMetadataLoader()
         {
             loader = new global::Export.Data.MetadataWriter(base.GetTaskType());
-            loader.dhu = base.__n935c461d61014fb1406ceab9();
+            loader.dhu = base.GetTaskName();
             loader.dht = this;
             if (!IsPagedRead)
             {

@@ -572,7 +572,7 @@ namespace App.Models
 			}
 			if (base.GetTaskType() == Messages.bks())
 			{
-				this.Job.dhu = base.__n935c461d61014fb1406ceab9();
+				this.Job.dhu = base.GetTaskName();
 				this.Job.hw();
 			}
 			return true;
@@ -681,7 +681,7 @@ namespace App.Models
 					{
 						return;
 					}
-					this.job.dhu = base.__n935c461d61014fb1406ceab9();
+					this.job.dhu = base.GetTaskName();
 				}
 			}
 			if (!this.SkipJobStart)
