@@ -598,17 +598,17 @@ namespace MetadataImport
 					{
 						// The third argument overwrites files that are already next to the
 						// project.
-						System.IO.File.Copy(OutputWriter.dce,__ne2ec5b4b2793b45b589e2862() + ResourceStrings.azx(),true);
+						System.IO.File.Copy(OutputWriter.dce,GetTaskFolderPath() + ResourceStrings.azx(),true);
 					}
 					// mil4K is preferred over dcf. Both go to the same target name, so only one of
 					// them is copied.
 					if(System.IO.File.Exists(OutputWriter.mil4K))
 					{
-						System.IO.File.Copy(OutputWriter.mil4K,__ne2ec5b4b2793b45b589e2862() + ResourceStrings.azy(),true);
+						System.IO.File.Copy(OutputWriter.mil4K,GetTaskFolderPath() + ResourceStrings.azy(),true);
 					}
 					else if(System.IO.File.Exists(OutputWriter.dcf))
 					{
-						System.IO.File.Copy(OutputWriter.dcf,__ne2ec5b4b2793b45b589e2862() + ResourceStrings.azy(),true);
+						System.IO.File.Copy(OutputWriter.dcf,GetTaskFolderPath() + ResourceStrings.azy(),true);
 					}	
 				}
 			}
@@ -735,7 +735,7 @@ namespace MetadataImport
 			m_objLocator	= new a.FileLocator();
 			if(!string.IsNullOrEmpty(PF7lmZ()))
 			{
-				m_objLocator.daf	= __ne2ec5b4b2793b45b589e2862();
+				m_objLocator.daf	= GetTaskFolderPath();
 			}
 		}
 		public void CreateFileWriter()

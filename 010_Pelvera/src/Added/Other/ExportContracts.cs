@@ -101,7 +101,7 @@ namespace ExportContracts
         }
 
         /// <summary>The task's folder.</summary>
-        protected string __ne2ec5b4b2793b45b589e2862()
+        protected string GetTaskFolderPath()
         {
             return TaskSettingsFolderPath;
         }

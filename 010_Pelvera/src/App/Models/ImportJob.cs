@@ -941,15 +941,15 @@ namespace App.Models
                     // overwrites an earlier copy. Copy errors are not caught here.
                     if (File.Exists(ConfigFilePath))
                     {
-                        File.Copy(ConfigFilePath, string.Concat(base.__ne2ec5b4b2793b45b589e2862(), Messages.cfd()), true);
+                        File.Copy(ConfigFilePath, string.Concat(base.GetTaskFolderPath(), Messages.cfd()), true);
                     }
                     if (File.Exists(SecondaryFilePath))
                     {
-                        File.Copy(SecondaryFilePath, string.Concat(base.__ne2ec5b4b2793b45b589e2862(), Messages.bih()), true);
+                        File.Copy(SecondaryFilePath, string.Concat(base.GetTaskFolderPath(), Messages.bih()), true);
                     }
                     if (File.Exists(AuxiliaryFilePath))
                     {
-                        File.Copy(AuxiliaryFilePath, string.Concat(base.__ne2ec5b4b2793b45b589e2862(), Messages.bip()), true);
+                        File.Copy(AuxiliaryFilePath, string.Concat(base.GetTaskFolderPath(), Messages.bip()), true);
                     }
                 }
             }
@@ -978,7 +978,7 @@ namespace App.Models
             // keeps its own default.
             if (!string.IsNullOrEmpty(base.PF7lmZ()))
             {
-                outputSettings.dgs = base.__ne2ec5b4b2793b45b589e2862();
+                outputSettings.dgs = base.GetTaskFolderPath();
             }
         }
 
