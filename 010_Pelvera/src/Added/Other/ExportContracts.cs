@@ -77,7 +77,7 @@ namespace ExportContracts
         }
 
         /// <summary>True for a task created through the re-import feature, whose rows carry complete paths.</summary>
-        protected bool __nccce10372b1a008d6c86f717()
+        protected bool IsCreatedThroughReimport()
         {
             return CreatedThroughReimportFeature;
         }

@@ -493,7 +493,7 @@ namespace App.Models
                         // comparison uses the untrimmed header.
                         if (base.GetTaskType() == Messages.bks() || base.GetTaskType() == Messages.bhd() || base.GetTaskType() == Messages.bov() || base.GetTaskType() == Messages.bow())
                         {
-                            if (base.__nccce10372b1a008d6c86f717())
+                            if (base.IsCreatedThroughReimport())
                             {
                                 if (!string.Equals(header, Messages.bkv(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsp(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsq(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bst(), StringComparison.InvariantCultureIgnoreCase))
                                 {
@@ -1664,7 +1664,7 @@ namespace App.Models
                                     // With the base flag set, every column except bkv, bsp, bsq
                                     // and bst is hidden. Without it, only the six named columns
                                     // are hidden. Comparisons use the untrimmed header.
-                                    if (base.__nccce10372b1a008d6c86f717())
+                                    if (base.IsCreatedThroughReimport())
                                     {
                                         if (!string.Equals(header, Messages.bkv(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsp(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bsq(), StringComparison.InvariantCultureIgnoreCase) && !string.Equals(header, Messages.bst(), StringComparison.InvariantCultureIgnoreCase))
                                         {
@@ -2208,7 +2208,7 @@ namespace App.Models
                         connection.Open();
                         // The alternate query is used only for the bfw and bfo task types, and only
                         // when the base flag is set.
-                        if ((taskType == Messages.bfw() || taskType == Messages.bfo()) && base.__nccce10372b1a008d6c86f717())
+                        if ((taskType == Messages.bfw() || taskType == Messages.bfo()) && base.IsCreatedThroughReimport())
                         {
                             query = Messages.cuj();
                         }
