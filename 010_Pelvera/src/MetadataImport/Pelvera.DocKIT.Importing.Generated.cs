@@ -589,7 +589,7 @@ namespace MetadataImport
 				OutputWriter.dcc		= GetTaskSettingsCSVFile(); 
 				OutputWriter.adk();
 
-				Archive.dfq	= __n24a8e812a644296a5c4b74e5();
+				Archive.dfq	= GetTaskSettingsProcessedItemsFile();
 				Archive.apj();
 
 				if(CopyFilesOnSave)
@@ -759,8 +759,8 @@ namespace MetadataImport
 			// itself before calling apj.
 			if(!CopyFilesOnSave)
 			{
-				m_objArchive.dfq	= __n24a8e812a644296a5c4b74e5();
-				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azl(),__n24a8e812a644296a5c4b74e5());
+				m_objArchive.dfq	= GetTaskSettingsProcessedItemsFile();
+				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azl(),GetTaskSettingsProcessedItemsFile());
 				m_objArchive.JBM4O();
 			}
 		}

@@ -71,7 +71,7 @@ namespace ExportContracts
 
         /// <summary>The task's list of processed items (MetadataImport's ExportJob writes its DataWriter there; TemplateHost
         /// names it GetSourceSite).</summary>
-        protected string __n24a8e812a644296a5c4b74e5()
+        protected string GetTaskSettingsProcessedItemsFile()
         {
             return TaskSettingsProcessedItemsFile;
         }
