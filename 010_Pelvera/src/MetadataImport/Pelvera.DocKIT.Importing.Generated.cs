@@ -934,7 +934,7 @@ namespace MetadataImport
 					return "";				
 				CurrentColumn = ResourceStrings.azi();				
 				if(System.DBNull.Value.Equals(Row[CurrentColumn]))					
-					return Evaluation.FileInspector.__nd5cd44803e992bab0b06305a();
+					return Evaluation.FileInspector.GetMoveRuleDefault();
 				return Row[CurrentColumn].ToString();			
 			}			
 			set			

@@ -37,7 +37,7 @@ namespace Contracts
     /// <summary>The default of a move rule's path and name: empty, as the model's SourceMoveItem.TargetLocation.</summary>
     public partial class AppPaths
     {
-        public static string __nd5cd44803e992bab0b06305a()
+        public static string GetMoveRuleDefault()
         {
             return string.Empty;
         }
@@ -49,9 +49,9 @@ namespace Evaluation
     /// <summary>MetadataImport's name of Contracts.AppPaths.</summary>
     public static class FileInspector
     {
-        public static string __nd5cd44803e992bab0b06305a()
+        public static string GetMoveRuleDefault()
         {
-            return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
+            return Contracts.AppPaths.GetMoveRuleDefault();
         }
     }
 }

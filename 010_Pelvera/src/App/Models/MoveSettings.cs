@@ -43,7 +43,7 @@ namespace App.Models
                     // stands in.
                     if (DBNull.Value.Equals(Row[CurrentColumn]))
                     {
-                        return AppPaths.__nd5cd44803e992bab0b06305a();
+                        return AppPaths.GetMoveRuleDefault();
                     }
                     else
                     {
@@ -53,7 +53,7 @@ namespace App.Models
                 }
                 else
                 {
-                    return AppPaths.__nd5cd44803e992bab0b06305a();
+                    return AppPaths.GetMoveRuleDefault();
                 }
             }
             set

@@ -385,18 +385,18 @@ public System.Data.DataTable SchemaTable {get {return SettingsTable;}}
 #endregion
 #region Accessor Methods
 /// <summary>
-/// The default comes from Contracts.AppPaths.__nd5cd44803e992bab0b06305a(). Setting "" empties the
+/// The default comes from Contracts.AppPaths.GetMoveRuleDefault(). Setting "" empties the
 /// cell, so the getter then returns that default, not "".
 /// </summary>
 public string Path {get {
 
 if (!HasRow())			
-    return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
+    return Contracts.AppPaths.GetMoveRuleDefault();
 
 // Get column name
 CurrentColumn = ImportMessages.bbl();
 if (DBNull.Value.Equals(Row[CurrentColumn]))
-	return Contracts.AppPaths.__nd5cd44803e992bab0b06305a();
+	return Contracts.AppPaths.GetMoveRuleDefault();
 else
     return Row[CurrentColumn].ToString();
 
