@@ -47,7 +47,7 @@ Public Class CategoryColorForm
     Private Sub LoadDefaultCategories()
 
         Try
-            Dim catFile As String = Contracts.AppPaths.__ne67bd8d3412cf0657045c596()
+            Dim catFile As String = Contracts.AppPaths.GetCategoryFilePath()
             Contracts.GridHelper.Sz1ySZ(CategoriesGrid)
             If CategoriesGrid.InvokeRequired Then
                 Contracts.GridHelper.ClearRows(CategoriesGrid)
@@ -111,7 +111,7 @@ Public Class CategoryColorForm
 
     Private Sub SaveDefaultCategories()
         Try
-            Dim catFile As String = Contracts.AppPaths.__ne67bd8d3412cf0657045c596()
+            Dim catFile As String = Contracts.AppPaths.GetCategoryFilePath()
             ' A new file gets an empty root element, so DocumentElement exists for AppendChild
             ' below.
             If Not (File.Exists(catFile)) Then

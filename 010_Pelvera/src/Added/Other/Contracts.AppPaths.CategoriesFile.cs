@@ -4,7 +4,7 @@ namespace Contracts
 {
     public partial class AppPaths
     {
-        public static string __ne67bd8d3412cf0657045c596()
+        public static string GetCategoryFilePath()
         {
             return Pelvera.DMS.TaskManager.CategoryFilePath;
         }
