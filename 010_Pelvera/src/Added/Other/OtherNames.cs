@@ -1,6 +1,6 @@
 // Names under which the other version's folders call code that stands elsewhere, missing from the first commit.
 // Each hands on to the one that holds the work: DocumentImport.AppContext (App.Models' ImportJob) is the task
-// activity log of DocumentImport.ProcessHost; ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16 (BdcFields' SiteContext,
+// activity log of DocumentImport.ProcessHost; ListValueSplitter.SqlText (BdcFields' SiteContext,
 // the "LoginName LIKE" user filter) is 017's SqlText; Evaluation.ConnectionStringBuilder (MetadataImport) is DocKIT's FileInfoFetcher;
 // Resources.ImportOptions (DocumentImport) is the model's FileOptions; Pelvera.BrivoLix.Importing.Model.MetadataOptions
 // (MetadataImport's ImportOptions2) is the model's MetadataOptions.
@@ -17,7 +17,7 @@ namespace DocumentImport
 
 namespace ListValueSplitter
 {
-    public static class __n70f0193ce42cd4a4ec9aaf16
+    public static class SqlText
     {
         /// <summary>Escapes the wildcard characters of a LIKE filter value (017's SqlText).</summary>
         public static string __ndfb3d05dbb3e022bf5dc94d8(string query)
