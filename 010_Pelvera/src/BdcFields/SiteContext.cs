@@ -808,7 +808,7 @@ namespace BdcFields
                 try
                 {
                     // Search in the metadata gathered
-                    rows = userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.SqlText.__ndfb3d05dbb3e022bf5dc94d8(name))), ResourceStrings.blh(), CsvFormatter.Quotes(name), ResourceStrings.bli(), CsvFormatter.Quotes(name)));
+                    rows = userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.SqlText.EscapeWildcardUnquoted(name))), ResourceStrings.blh(), CsvFormatter.Quotes(name), ResourceStrings.bli(), CsvFormatter.Quotes(name)));
 
                     if (rows != null)
                     {
@@ -822,7 +822,7 @@ namespace BdcFields
                             rows = null;
 
                             // Search by login name
-                            rows = this.userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.SqlText.__ndfb3d05dbb3e022bf5dc94d8(name)))));
+                            rows = this.userTable.Select(string.Concat(ResourceStrings.blf(), CsvFormatter.Quotes(string.Concat(ResourceStrings.blg(), ListValueSplitter.SqlText.EscapeWildcardUnquoted(name)))));
 
                             // DataTable.Select returns an empty array rather than null when
                             // nothing matches. Each next filter (login name, then blj(), blk(),

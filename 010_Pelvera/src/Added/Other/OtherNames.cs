@@ -20,7 +20,7 @@ namespace ListValueSplitter
     public static class SqlText
     {
         /// <summary>Escapes the wildcard characters of a LIKE filter value (017's SqlText).</summary>
-        public static string __ndfb3d05dbb3e022bf5dc94d8(string query)
+        public static string EscapeWildcardUnquoted(string query)
         {
             return Pelvera.Windows.Application.Text.SqlText.EscapeWildcardUnquoted(query);
         }
