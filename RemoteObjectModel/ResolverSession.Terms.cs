@@ -55,7 +55,7 @@ namespace __n9571a7e38acef1757c493517
 
         /// <summary>Creates the levels of the path below the term parentId (the term set itself for an empty id) and
         /// returns the last one created.</summary>
-        public TermServiceClient.TermRecord __n6ab846e0b7b8c96c90bff851(string parentId, string remainingPath)
+        public TermServiceClient.TermRecord CreateMissingTerms(string parentId, string remainingPath)
         {
             Guid parentGuid = new Guid(parentId);
             TermSetItem parent = parentGuid == Guid.Empty ? (TermSetItem)termSet : termSet.GetTerm(parentGuid);

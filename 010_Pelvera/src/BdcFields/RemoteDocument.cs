@@ -1470,7 +1470,7 @@ namespace BdcFields
                 {
                     if (canCreate == true && !String.IsNullOrEmpty(remainingPath))
                     {
-                        result = field.ResolverState.__n6ab846e0b7b8c96c90bff851(parentId, remainingPath);
+                        result = field.ResolverState.CreateMissingTerms(parentId, remainingPath);
                     }
                 }
                 catch (Exception ex)

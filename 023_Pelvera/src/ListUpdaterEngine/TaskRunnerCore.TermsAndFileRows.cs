@@ -215,7 +215,7 @@ namespace ListUpdaterEngine
 						{
 							if (String.IsNullOrEmpty(remainingPath) == false)
 							{
-								termDetails = spWeb.__n6ab846e0b7b8c96c90bff851(termGuid, parentTermGuid, remainingPath);
+								termDetails = spWeb.CreateMissingTerms(termGuid, parentTermGuid, remainingPath);
 							}
 						}
 					}

@@ -425,7 +425,7 @@ namespace ListUpdaterEngine {
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = field.__n6ab846e0b7b8c96c90bff851(parentId, missingPath);
+                        created = field.CreateMissingTerms(parentId, missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;

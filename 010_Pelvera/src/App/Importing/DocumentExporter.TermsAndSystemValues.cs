@@ -202,7 +202,7 @@ namespace App.Importing
                 {
                     if (hasValidTermName && !string.IsNullOrEmpty(nonExistingLevelTerm))
                     {
-                        ret = termCache.__n6ab846e0b7b8c96c90bff851(currentTermId, currentSetId, nonExistingLevelTerm);
+                        ret = termCache.CreateMissingTerms(currentTermId, currentSetId, nonExistingLevelTerm);
                     }
                 }
                 catch (Exception ex)
