@@ -12,7 +12,7 @@ namespace MetadataImport
 	/// Import source that keeps the project's settings tables, loads the metadata sheet over OLE
 	/// DB, checks its path and destination columns, and writes exporter and log outputs on Save.
 	/// </summary>
-	public partial class ExportJob : Evaluation.__n41d8c464ee4d97ccfcd2343d, IImportSource
+	public partial class ExportJob : Evaluation.ImportProjectBase, IImportSource
 	{
 		private DataTableSchema m_objMainTable;
 		private Pelvera.DocKIT.Controls.ColumnMapping m_objColumnMapping;

@@ -234,9 +234,9 @@ namespace Evaluation
 
     /// <summary>MetadataImport's import project (ExportJob): an import task's settings, read by the names App.Models'
     /// task settings use too (ExportContracts.ImportTaskBase: GUYpNZ, __n092b…, __n935c…, pYnjl …).</summary>
-    public abstract class __n41d8c464ee4d97ccfcd2343d : ExportContracts.ImportTaskBase
+    public abstract class ImportProjectBase : ExportContracts.ImportTaskBase
     {
-        protected __n41d8c464ee4d97ccfcd2343d(string projectName, string structureXml) : base(projectName, structureXml)
+        protected ImportProjectBase(string projectName, string structureXml) : base(projectName, structureXml)
         {
         }
     }
