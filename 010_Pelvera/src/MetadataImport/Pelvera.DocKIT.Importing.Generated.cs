@@ -193,7 +193,7 @@ namespace MetadataImport
 			m_objOutputWriter	= null;
 			m_objArchive		= null;			
 
-			if(PF7lmZ() != "")
+			if(GetSavedSettingsFile() != "")
 			{
 				Read();
 				// Accepting changes right after Read marks the loaded rows as unchanged, so they
@@ -228,7 +228,7 @@ namespace MetadataImport
 
 			SetCustomFilePath(p_fileName);
 
-			if(PF7lmZ() != "")
+			if(GetSavedSettingsFile() != "")
 			{
 				Read();
 				GUYpNZ().AcceptChanges();
@@ -701,7 +701,7 @@ namespace MetadataImport
 			string strSourceType = GetTaskType();
 			if(strSourceType == ResourceStrings.ayu())
 			{
-					if(PF7lmZ() == "")
+					if(GetSavedSettingsFile() == "")
 						return;
 
 					m_objExporter.dej			= GetTaskName();
@@ -733,7 +733,7 @@ namespace MetadataImport
 		public void CreateLocator()
 		{
 			m_objLocator	= new a.FileLocator();
-			if(!string.IsNullOrEmpty(PF7lmZ()))
+			if(!string.IsNullOrEmpty(GetSavedSettingsFile()))
 			{
 				m_objLocator.daf	= GetTaskFolderPath();
 			}

@@ -46,7 +46,7 @@ namespace ExportContracts
         }
 
         /// <summary>The saved settings to read ("" for a task not saved yet).</summary>
-        protected string PF7lmZ()
+        protected string GetSavedSettingsFile()
         {
             return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";
         }

@@ -11,7 +11,7 @@ namespace MetadataImport
             return TaskType;
         }
 
-        /// <summary>The saved settings to read, "" for a task not saved yet (PF7lmZ).</summary>
+        /// <summary>The saved settings to read, "" for a task not saved yet (GetSavedSettingsFile).</summary>
         protected string GetSelfPath()
         {
             return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";

@@ -361,7 +361,7 @@ namespace App.Models
             InitializeSeparators();
             // Stored settings are read only when the base returns a non-empty value. AcceptChanges
             // then marks the loaded data as unchanged.
-            if (base.PF7lmZ() != "")
+            if (base.GetSavedSettingsFile() != "")
             {
                 Read();
                 base.GUYpNZ().AcceptChanges();
@@ -406,7 +406,7 @@ namespace App.Models
             // This is the only difference from the other constructor. argument goes to SetCustomFilePath
             // before the Read step.
             base.SetCustomFilePath(argument);
-            if (base.PF7lmZ() != "")
+            if (base.GetSavedSettingsFile() != "")
             {
                 Read();
                 base.GUYpNZ().AcceptChanges();
@@ -976,7 +976,7 @@ namespace App.Models
             outputSettings = new a.ConnectionSettings();
             // dgs is set only when the base returns a non-empty value. Otherwise OutputSettings
             // keeps its own default.
-            if (!string.IsNullOrEmpty(base.PF7lmZ()))
+            if (!string.IsNullOrEmpty(base.GetSavedSettingsFile()))
             {
                 outputSettings.dgs = base.GetTaskFolderPath();
             }
@@ -988,7 +988,7 @@ namespace App.Models
         /// </summary>
         public void InitializeMetadataWriter()
         {
-            metadataWriter = new MetadataWriter(base.GetTaskType(), ConfigFilePath, base.PF7lmZ(), AuxiliaryFilePath);
+            metadataWriter = new MetadataWriter(base.GetTaskType(), ConfigFilePath, base.GetSavedSettingsFile(), AuxiliaryFilePath);
             metadataWriter.JBM4O();
         }
 

@@ -152,7 +152,7 @@ namespace App.Models
 			}
 		}
 		/// <summary>
-		/// Settings are read only when base.PF7lmZ() is non-empty. AcceptChanges right after Read
+		/// Settings are read only when base.GetSavedSettingsFile() is non-empty. AcceptChanges right after Read
 		/// marks the loaded rows unchanged, so loading alone leaves no pending changes.
 		/// </summary>
 		public MetadataImportSet(string e, string h) : base(e, h)
@@ -160,7 +160,7 @@ namespace App.Models
 			this.job = null;
 			this.report = null;
 			this.history = null;
-			if (base.PF7lmZ() != "")
+			if (base.GetSavedSettingsFile() != "")
 			{
 				this.Read();
 				base.GUYpNZ().AcceptChanges();
@@ -189,7 +189,7 @@ namespace App.Models
 			this.Storage.Value = this.ConnectionTable.MetadataXmlRoot;
 		}
 		/// <summary>
-		/// Same as the two-argument constructor, except that m goes to base.SetCustomFilePath before PF7lmZ is
+		/// Same as the two-argument constructor, except that m goes to base.SetCustomFilePath before GetSavedSettingsFile is
 		/// checked and the settings are read.
 		/// </summary>
 		public MetadataImportSet(string e, string h, string m) : base(e, h)
@@ -198,7 +198,7 @@ namespace App.Models
 			this.report = null;
 			this.history = null;
 			base.SetCustomFilePath(m);
-			if (base.PF7lmZ() != "")
+			if (base.GetSavedSettingsFile() != "")
 			{
 				this.Read();
 				base.GUYpNZ().AcceptChanges();
@@ -677,7 +677,7 @@ namespace App.Models
 				}
 				else
 				{
-					if (base.PF7lmZ() == "")
+					if (base.GetSavedSettingsFile() == "")
 					{
 						return;
 					}
