@@ -198,7 +198,7 @@ namespace MetadataImport
 				Read();
 				// Accepting changes right after Read marks the loaded rows as unchanged, so they
 				// don't count as pending edits.
-				GUYpNZ().AcceptChanges();
+				GetSettingsDataSet().AcceptChanges();
 				ReadTaskDetails();
 			}
 
@@ -231,7 +231,7 @@ namespace MetadataImport
 			if(GetSavedSettingsFile() != "")
 			{
 				Read();
-				GUYpNZ().AcceptChanges();
+				GetSettingsDataSet().AcceptChanges();
 				ReadTaskDetails();
 			}
 
@@ -557,16 +557,16 @@ namespace MetadataImport
 			m_objFields				= new FlagRecord();
 			m_objMoveRules			= new MoveRuleTable();
 			m_objProfile			= new a.ProfileSchema();
-			this.GUYpNZ().Tables.Add(m_objMainTable.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objConnectionTable.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objOptionsTable.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objProfile.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objPathSettings.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objSettings.SchemaTable);
-			this.GUYpNZ().Tables.Add(m_objMappings.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objMappings.KAttG.InnerTable);
-			this.GUYpNZ().Tables.Add(m_objFields.Table);
-			this.GUYpNZ().Tables.Add(m_objMoveRules.Schema);
+			this.GetSettingsDataSet().Tables.Add(m_objMainTable.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objConnectionTable.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objOptionsTable.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objProfile.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objPathSettings.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objSettings.SchemaTable);
+			this.GetSettingsDataSet().Tables.Add(m_objMappings.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objMappings.KAttG.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objFields.Table);
+			this.GetSettingsDataSet().Tables.Add(m_objMoveRules.Schema);
 		}
 		public override bool Save()
 		{

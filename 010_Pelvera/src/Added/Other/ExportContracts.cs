@@ -83,7 +83,7 @@ namespace ExportContracts
         }
 
         /// <summary>The task's settings tables.</summary>
-        protected DataSet GUYpNZ()
+        protected DataSet GetSettingsDataSet()
         {
             return Dataset;
         }

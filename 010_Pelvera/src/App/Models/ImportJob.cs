@@ -364,7 +364,7 @@ namespace App.Models
             if (base.GetSavedSettingsFile() != "")
             {
                 Read();
-                base.GUYpNZ().AcceptChanges();
+                base.GetSettingsDataSet().AcceptChanges();
                 base.ReadTaskDetails();
             }
             if (!SourceSettings.ShouldOverwrite)
@@ -409,7 +409,7 @@ namespace App.Models
             if (base.GetSavedSettingsFile() != "")
             {
                 Read();
-                base.GUYpNZ().AcceptChanges();
+                base.GetSettingsDataSet().AcceptChanges();
                 base.ReadTaskDetails();
             }
             if (!SourceSettings.ShouldOverwrite)
@@ -899,23 +899,23 @@ namespace App.Models
             permissionSettings = new App.Permissions.PermissionSettings();
             keyTable = new KeyTable();
             changeFilter = new ChangeFilter();
-            base.GUYpNZ().Tables.Add(sourceTable.Table);
-            base.GUYpNZ().Tables.Add(sourceTable.Columns.InnerTable);
-            base.GUYpNZ().Tables.Add(settingsRow.Table);
-            base.GUYpNZ().Tables.Add(importOptions.Table);
-            base.GUYpNZ().Tables.Add(permissionSettings.Table);
-            base.GUYpNZ().Tables.Add(settingEntry.Table);
-            base.GUYpNZ().Tables.Add(sourceSettings.Table);
-            base.GUYpNZ().Tables.Add(sourceSettings.ImportProfiles.InnerTable);
-            base.GUYpNZ().Tables.Add(sourceSettings.FieldMappings.InnerTable);
-            base.GUYpNZ().Tables.Add(optionsRow.Table);
-            base.GUYpNZ().Tables.Add(optionsRow.Rows.InnerTable);
-            base.GUYpNZ().Tables.Add(configOptions.Table);
-            base.GUYpNZ().Tables.Add(configOptions.Extras.InnerTable);
-            base.GUYpNZ().Tables.Add(optionsTable.Table);
-            base.GUYpNZ().Tables.Add(moveSettings.Table);
-            base.GUYpNZ().Tables.Add(keyTable.Table);
-            base.GUYpNZ().Tables.Add(changeFilter.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceTable.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceTable.Columns.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(settingsRow.Table);
+            base.GetSettingsDataSet().Tables.Add(importOptions.Table);
+            base.GetSettingsDataSet().Tables.Add(permissionSettings.Table);
+            base.GetSettingsDataSet().Tables.Add(settingEntry.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceSettings.Table);
+            base.GetSettingsDataSet().Tables.Add(sourceSettings.ImportProfiles.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(sourceSettings.FieldMappings.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(optionsRow.Table);
+            base.GetSettingsDataSet().Tables.Add(optionsRow.Rows.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(configOptions.Table);
+            base.GetSettingsDataSet().Tables.Add(configOptions.Extras.InnerTable);
+            base.GetSettingsDataSet().Tables.Add(optionsTable.Table);
+            base.GetSettingsDataSet().Tables.Add(moveSettings.Table);
+            base.GetSettingsDataSet().Tables.Add(keyTable.Table);
+            base.GetSettingsDataSet().Tables.Add(changeFilter.Table);
         }
 
         /// <summary>

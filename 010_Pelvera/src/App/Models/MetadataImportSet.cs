@@ -163,7 +163,7 @@ namespace App.Models
 			if (base.GetSavedSettingsFile() != "")
 			{
 				this.Read();
-				base.GUYpNZ().AcceptChanges();
+				base.GetSettingsDataSet().AcceptChanges();
 				base.ReadTaskDetails();
 			}
 			if (!this.ConnectionTable.IsMetadataOverwriteEnabled)
@@ -201,7 +201,7 @@ namespace App.Models
 			if (base.GetSavedSettingsFile() != "")
 			{
 				this.Read();
-				base.GUYpNZ().AcceptChanges();
+				base.GetSettingsDataSet().AcceptChanges();
 				base.ReadTaskDetails();
 			}
 			if (!this.ConnectionTable.IsMetadataOverwriteEnabled)
@@ -537,24 +537,24 @@ namespace App.Models
 			this.fields = new ConfigOptions();
 			this.options = new ImportOptionsTable();
 			this.validations = new MoveSettings();
-			base.GUYpNZ().Tables.Add(this.sourceTable.Table);
-			base.GUYpNZ().Tables.Add(this.targetTable.Table);
-			base.GUYpNZ().Tables.Add(this.settingsTable.Table);
-			base.GUYpNZ().Tables.Add(this.connectionTable.SchemaTable);
-			base.GUYpNZ().Tables.Add(this.storage.Table);
-			base.GUYpNZ().Tables.Add(this.connectionTable.Lookup.Table);
-			base.GUYpNZ().Tables.Add(this.connectionTable.Options.Table);
-			base.GUYpNZ().Tables.Add(this.fields.Table);
-			base.GUYpNZ().Tables.Add(this.fields.Extras.Table);
-			base.GUYpNZ().Tables.Add(this.options.Table);
-			base.GUYpNZ().Tables.Add(this.validations.Table);
+			base.GetSettingsDataSet().Tables.Add(this.sourceTable.Table);
+			base.GetSettingsDataSet().Tables.Add(this.targetTable.Table);
+			base.GetSettingsDataSet().Tables.Add(this.settingsTable.Table);
+			base.GetSettingsDataSet().Tables.Add(this.connectionTable.SchemaTable);
+			base.GetSettingsDataSet().Tables.Add(this.storage.Table);
+			base.GetSettingsDataSet().Tables.Add(this.connectionTable.Lookup.Table);
+			base.GetSettingsDataSet().Tables.Add(this.connectionTable.Options.Table);
+			base.GetSettingsDataSet().Tables.Add(this.fields.Table);
+			base.GetSettingsDataSet().Tables.Add(this.fields.Extras.Table);
+			base.GetSettingsDataSet().Tables.Add(this.options.Table);
+			base.GetSettingsDataSet().Tables.Add(this.validations.Table);
 			DataRelation dataRelation = new DataRelation(Messages.cxl(), this.connectionTable.SchemaTable.Columns[text], this.connectionTable.Lookup.Table.Columns[text], true);
 			DataRelation dataRelation2 = new DataRelation(Messages.cxm(), this.connectionTable.SchemaTable.Columns[text], this.connectionTable.Options.Table.Columns[text], true);
-			base.GUYpNZ().Relations.Add(dataRelation);
+			base.GetSettingsDataSet().Relations.Add(dataRelation);
 			// Nested is set so that child rows are written inside their schema row when the set is
 			// saved as XML.
 			dataRelation.Nested = true;
-			base.GUYpNZ().Relations.Add(dataRelation2);
+			base.GetSettingsDataSet().Relations.Add(dataRelation2);
 			dataRelation2.Nested = true;
 		}
 		/// <summary>
