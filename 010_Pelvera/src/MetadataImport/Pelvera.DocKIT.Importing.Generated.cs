@@ -572,7 +572,7 @@ namespace MetadataImport
 		{
 			// Called before base.Save() with true when files are to be copied or there are edits.
 			// If base.Save() fails, the exporter, writers and copies below are all skipped.
-			pYnjl(CopyFilesOnSave || HasChanges);
+			SetSaveRequested(CopyFilesOnSave || HasChanges);
 			if (!base.Save()) 
 			{
 				return false;

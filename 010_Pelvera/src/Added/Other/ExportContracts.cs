@@ -28,7 +28,7 @@ namespace ExportContracts
 
         private bool saveRequested;
 
-        /// <summary>Writes the settings only when the task asked for it (pYnjl) since the last save.</summary>
+        /// <summary>Writes the settings only when the task asked for it (SetSaveRequested) since the last save.</summary>
         public override bool Save()
         {
             if (!saveRequested)
@@ -40,7 +40,7 @@ namespace ExportContracts
         }
 
         /// <summary>Marks the settings to be written by the next Save.</summary>
-        protected void pYnjl(bool value)
+        protected void SetSaveRequested(bool value)
         {
             saveRequested = value;
         }

@@ -29,7 +29,7 @@ namespace MetadataImport
             RetrieveTaskDetailsFromDataSet();
         }
 
-        /// <summary>Marks the settings to be written by the next Save (pYnjl).</summary>
+        /// <summary>Marks the settings to be written by the next Save (SetSaveRequested).</summary>
         protected void IsReCreateProcess(bool value)
         {
             SetDirty(value);

@@ -925,7 +925,7 @@ namespace App.Models
         {
             // The flag goes to the base before base.Save runs. CopyAttachmentsOnSave alone affects
             // only this flag. Copying needs IsMetadataModified too.
-            base.pYnjl(CopyAttachmentsOnSave || IsMetadataModified);
+            base.SetSaveRequested(CopyAttachmentsOnSave || IsMetadataModified);
             if (!base.Save())
             {
                 return false;

@@ -558,13 +558,13 @@ namespace App.Models
 			dataRelation2.Nested = true;
 		}
 		/// <summary>
-		/// pYnjl gets whether anything changed or the metadata is new, before the base save. The
+		/// SetSaveRequested gets whether anything changed or the metadata is new, before the base save. The
 		/// job is updated only in bks mode and only after the base save succeeds. Reading Job here
 		/// may create and start it.
 		/// </summary>
 		public override bool Save()
 		{
-			this.pYnjl(this.IsModified || this.IsNewMetadata);
+			this.SetSaveRequested(this.IsModified || this.IsNewMetadata);
 			if (!base.Save())
 			{
 				bool result = false;
