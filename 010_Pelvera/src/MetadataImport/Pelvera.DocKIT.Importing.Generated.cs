@@ -695,7 +695,7 @@ namespace MetadataImport
 		public void CreateExporter()
 		{
 			// Each branch returns early when its key value is empty, which leaves dej unset and
-			// skips JBM4O.
+			// skips LoadFromFile.
 			m_objExporter		= new JobExporter(GetTaskType());
 
 			string strSourceType = GetTaskType();
@@ -713,7 +713,7 @@ namespace MetadataImport
 
 					m_objExporter.dej		= m_objPathSettings.z86OZ;
 					m_objExporter.dek		= m_objPathSettings.dae;
-					// Reset here so JBM4O below always runs for this source type, even after
+					// Reset here so LoadFromFile below always runs for this source type, even after
 					// FillFromDatabase has set the flag.
 					IsDataLoaded				= false;
 			}
@@ -728,7 +728,7 @@ namespace MetadataImport
 					m_objExporter.dek		= m_objSettings.ElementText;
 			}
 			if(!IsDataLoaded)
-				m_objExporter.JBM4O();
+				m_objExporter.LoadFromFile();
 		}
 		public void CreateLocator()
 		{
@@ -742,26 +742,26 @@ namespace MetadataImport
 		{
 			m_objOutputWriter = new ExportFileHandler(GetTaskType());
 
-			// With CopyFilesOnSave on, dcc stays unset and JBM4O is not called. Save sets dcc
+			// With CopyFilesOnSave on, dcc stays unset and LoadFromFile is not called. Save sets dcc
 			// itself before calling adk.
 			if(!CopyFilesOnSave)
 			{
 				m_objOutputWriter.dcc = GetTaskSettingsCSVFile();
 				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azm(),GetTaskSettingsCSVFile());
-				m_objOutputWriter.JBM4O();
+				m_objOutputWriter.LoadFromFile();
 			}
 		}
 		public void CreateDataWriter()
 		{
 			m_objArchive = new DataWriter(GetTaskType());
 
-			// With CopyFilesOnSave on, dfq stays unset and JBM4O is not called. Save sets dfq
+			// With CopyFilesOnSave on, dfq stays unset and LoadFromFile is not called. Save sets dfq
 			// itself before calling apj.
 			if(!CopyFilesOnSave)
 			{
 				m_objArchive.dfq	= GetTaskSettingsProcessedItemsFile();
 				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azl(),GetTaskSettingsProcessedItemsFile());
-				m_objArchive.JBM4O();
+				m_objArchive.LoadFromFile();
 			}
 		}
 		public string MetadataFilePath
@@ -790,7 +790,7 @@ namespace MetadataImport
 		{
 			string		strError				= "";
 			bool		blnHasErrorOccured		= false;
-			// Set before loading, so CreateExporter skips JBM4O for every source type except the
+			// Set before loading, so CreateExporter skips LoadFromFile for every source type except the
 			// azn branch, which resets the flag.
 			IsDataLoaded						= true;
 			

@@ -18,7 +18,7 @@ namespace Export.Data
         }
 
         /// <summary>Reads the entries from the task's file (LoadFromXml).</summary>
-        public bool JBM4O()
+        public bool LoadFromFile()
         {
             return LoadFromXml();
         }

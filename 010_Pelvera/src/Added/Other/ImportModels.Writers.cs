@@ -63,7 +63,7 @@ namespace MetadataImport
             return true;
         }
 
-        public bool JBM4O()
+        public bool LoadFromFile()
         {
             return LoadConfiguredDetails();
         }

@@ -224,7 +224,7 @@ namespace Export.Data
             }
         }
 
-        public void JBM4O()
+        public void LoadFromFile()
         {
             LoadFromXml();
         }

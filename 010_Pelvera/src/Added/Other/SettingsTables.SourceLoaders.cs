@@ -54,7 +54,7 @@ namespace Export.Data
         }
 
         /// <summary>LoadFromXml under the name App.Models' ImportJob calls it by.</summary>
-        public bool JBM4O()
+        public bool LoadFromFile()
         {
             return LoadFromXml();
         }
@@ -179,7 +179,7 @@ namespace MetadataImport
     /// The export files of a working mode (ImportDocument.ExportHandler, ExportJob.OutputWriter): Export.Data's import log
     /// (FileEntryTable, ImportJob.ImportWriter) under these projects' names – the entries written to the task's list of
     /// items (DestinationSite/dcc = ExportPath, SetDescription/adk = ExportToFile), read from its log file
-    /// (LoadConfiguredDetails/JBM4O = LoadFromXml; ConfirmReportPath/dce), its auxiliary file being the error report
+    /// (LoadConfiguredDetails/LoadFromFile = LoadFromXml; ConfirmReportPath/dce), its auxiliary file being the error report
     /// (ReportPathForManualUse/mil4K, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
     /// </summary>
     public class ExportFileHandler : Export.Data.FileEntryTable

@@ -75,7 +75,7 @@ namespace App.Models
         private long metadataRowCount;
         private OleDbDataReader mappingDataReader;
         /// <summary>
-        /// Set by the page readers. Once true, a newly created loader skips JBM4O.
+        /// Set by the page readers. Once true, a newly created loader skips LoadFromFile.
         /// </summary>
         private bool isPagedRead;
 
@@ -957,7 +957,7 @@ namespace App.Models
         }
 
         /// <summary>
-        /// Each call replaces the loader. JBM4O runs only when no paged read has started on this
+        /// Each call replaces the loader. LoadFromFile runs only when no paged read has started on this
         /// job.
         /// </summary>
         public void InitializeMetadataLoader()
@@ -967,7 +967,7 @@ namespace App.Models
             loader.dht = this;
             if (!IsPagedRead)
             {
-                loader.JBM4O();
+                loader.LoadFromFile();
             }
         }
 
@@ -989,13 +989,13 @@ namespace App.Models
         public void InitializeMetadataWriter()
         {
             metadataWriter = new MetadataWriter(base.GetTaskType(), ConfigFilePath, base.GetSavedSettingsFile(), AuxiliaryFilePath);
-            metadataWriter.JBM4O();
+            metadataWriter.LoadFromFile();
         }
 
         public void InitializeMappingReader()
         {
             historyView = new HistoryView(this);
-            historyView.JBM4O();
+            historyView.LoadFromFile();
         }
 
         /// <summary>
@@ -1601,7 +1601,7 @@ namespace App.Models
             bool hasError = false;
             string filePath = BatchFilePath;
             string sheetName = BatchFileArgument;
-            // Set before anything else. InitializeMetadataLoader skips loader.JBM4O() when this
+            // Set before anything else. InitializeMetadataLoader skips loader.LoadFromFile() when this
             // flag is true, so it only has that effect if this method runs before Loader is first
             // read.
             IsPagedRead = true;

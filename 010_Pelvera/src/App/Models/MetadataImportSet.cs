@@ -686,7 +686,7 @@ namespace App.Models
 			}
 			if (!this.SkipJobStart)
 			{
-				this.job.JBM4O();
+				this.job.LoadFromFile();
 			}
 		}
 		public void LoadReport()
