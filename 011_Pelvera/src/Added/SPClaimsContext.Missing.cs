@@ -68,7 +68,6 @@ namespace Pelvera.SharePoint.Core.Extensions
     {
         // Other names under which the files read a node's value, empty when the node is missing.
         internal static string ValueOrEmpty(this System.Xml.XPath.XPathNavigator navigator) => navigator.GetNodeValueOrEmpty();
-        internal static string IU6fdZ(this System.Xml.XPath.XPathNavigator navigator) => navigator.GetNodeValueOrEmpty();
         internal static string GetStringValue(this System.Xml.XPath.XPathNavigator navigator) => navigator.GetNodeValueOrEmpty();
 
         /// <summary>The node's value; a missing node throws with the name of what was read.</summary>

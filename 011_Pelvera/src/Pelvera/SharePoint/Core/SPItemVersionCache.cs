@@ -295,16 +295,16 @@ namespace Pelvera.SharePoint.Core
             {
                 try
                 {
-                    var url = propertyNavigator.SelectSingleNode("d:Url", SPClaimsContext.DefaultNamespaces)?.IU6fdZ();
+                    var url = propertyNavigator.SelectSingleNode("d:Url", SPClaimsContext.DefaultNamespaces)?.GetNodeValueOrEmpty();
                     // A "/" is inserted here, unlike MountAsync; if d:Url is missing the result is
                     // the web URL followed by "/".
                     VersionUrl = _parent.ContainingList.ParentWeb.Url + "/" + url;                    
-                    VersionString = propertyNavigator.SelectSingleNode("d:VersionLabel", SPClaimsContext.DefaultNamespaces)?.IU6fdZ();
-                    if (!long.TryParse(propertyNavigator.SelectSingleNode("d:Length", SPClaimsContext.DefaultNamespaces)?.IU6fdZ(), out Size))
+                    VersionString = propertyNavigator.SelectSingleNode("d:VersionLabel", SPClaimsContext.DefaultNamespaces)?.GetNodeValueOrEmpty();
+                    if (!long.TryParse(propertyNavigator.SelectSingleNode("d:Length", SPClaimsContext.DefaultNamespaces)?.GetNodeValueOrEmpty(), out Size))
                     {
                         Size = 0;
                     }
-                    Created = propertyNavigator.SelectSingleNode("d:Created", SPClaimsContext.DefaultNamespaces)?.IU6fdZ();
+                    Created = propertyNavigator.SelectSingleNode("d:Created", SPClaimsContext.DefaultNamespaces)?.GetNodeValueOrEmpty();
                     ID = SPItemCache.GetUIVersion(VersionString);
                 }
                 catch (Exception ex)

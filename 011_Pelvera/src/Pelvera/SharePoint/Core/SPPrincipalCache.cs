@@ -82,10 +82,10 @@ namespace Pelvera.SharePoint.Core
             while (iterator.MoveNext())
             {
                 this.ID = iterator.Current.SelectSingleNode("d:Id", SPClaimsContext.DefaultNamespaces).ValueAsInt;
-                this.Title = iterator.Current.SelectSingleNode("d:Title", SPClaimsContext.DefaultNamespaces).IU6fdZ();
-                this.LoginName = iterator.Current.SelectSingleNode("d:LoginName", SPClaimsContext.DefaultNamespaces).IU6fdZ();
+                this.Title = iterator.Current.SelectSingleNode("d:Title", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
+                this.LoginName = iterator.Current.SelectSingleNode("d:LoginName", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
                 this.Name = this.LoginName;
-                this.Email = iterator.Current.SelectSingleNode("d:Email", SPClaimsContext.DefaultNamespaces).IU6fdZ();
+                this.Email = iterator.Current.SelectSingleNode("d:Email", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
                 // PrincipalType is cast directly from the server's integer, with no range check.
                 this.Type = (SPPrincipalType)iterator.Current.SelectSingleNode("d:PrincipalType", SPClaimsContext.DefaultNamespaces).ValueAsInt;
                 if (!String.IsNullOrEmpty(this.LoginName))
@@ -101,13 +101,13 @@ namespace Pelvera.SharePoint.Core
 
         public SPPrincipalCache(XPathNavigator navigator)
         {
-            string ids = navigator.SelectSingleNode("d:Id", SPClaimsContext.DefaultNamespaces).IU6fdZ();
+            string ids = navigator.SelectSingleNode("d:Id", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
             this.ID = int.Parse(ids);
-            this.Name = navigator.SelectSingleNode("d:Name", SPClaimsContext.DefaultNamespaces).IU6fdZ();
-            this.Title = navigator.SelectSingleNode("d:Title", SPClaimsContext.DefaultNamespaces).IU6fdZ();
-            this.LoginName = navigator.SelectSingleNode("d:UserName", SPClaimsContext.DefaultNamespaces).IU6fdZ();
-            this.Email = navigator.SelectSingleNode("d:EMail", SPClaimsContext.DefaultNamespaces).IU6fdZ();
-            this.Type = GetPrincipalType(navigator.SelectSingleNode("d:ContentTypeId", SPClaimsContext.DefaultNamespaces).IU6fdZ());
+            this.Name = navigator.SelectSingleNode("d:Name", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
+            this.Title = navigator.SelectSingleNode("d:Title", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
+            this.LoginName = navigator.SelectSingleNode("d:UserName", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
+            this.Email = navigator.SelectSingleNode("d:EMail", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty();
+            this.Type = GetPrincipalType(navigator.SelectSingleNode("d:ContentTypeId", SPClaimsContext.DefaultNamespaces).GetNodeValueOrEmpty());
             if (!String.IsNullOrEmpty(this.LoginName))
             {
                 this.TrimmedLoginName = SPClaimsContext.GetTrimmedLoginName(this.LoginName);
