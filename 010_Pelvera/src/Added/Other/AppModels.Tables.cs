@@ -19,12 +19,6 @@ namespace App.Models
             AddEntry(optionText, sourceColumn, destinationKey, defaultValue);
         }
 
-        /// <summary>The row of a destination key, or null.</summary>
-        public DataRow ZRm4lZ(string destinationKey)
-        {
-            return FindEntry(destinationKey);
-        }
-
         public void fh()
         {
             ClearEntries();

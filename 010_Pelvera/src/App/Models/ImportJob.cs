@@ -1010,7 +1010,7 @@ namespace App.Models
             MetadataSettings settings = new MetadataSettings();
             try
             {
-                DataRow nameRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.љ());
+                DataRow nameRow = SourceSettings.FieldMappings.FindEntry(Messages.љ());
                 string nameColumn, alternateName;
                 MetadataNameOptions nameOption;
                 if (nameRow != null)
@@ -1028,7 +1028,7 @@ namespace App.Models
                     settings.FileName = nameColumn;
                     settings.FolderName = nameColumn;
                 }
-                DataRow createdDateRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.bqa());
+                DataRow createdDateRow = SourceSettings.FieldMappings.FindEntry(Messages.bqa());
                 string createdDateColumn, alternateCreatedDate;
                 MetadataSystemDateUpdateOptions createdDateOption;
                 if (createdDateRow != null)
@@ -1047,7 +1047,7 @@ namespace App.Models
                     settings.FileCreatedDate = createdDateColumn;
                     settings.FolderCreatedDate = createdDateColumn;
                 }
-                DataRow modifiedDateRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.bqb());
+                DataRow modifiedDateRow = SourceSettings.FieldMappings.FindEntry(Messages.bqb());
                 string modifiedDateColumn, alternateModifiedDate;
                 MetadataSystemDateUpdateOptions modifiedDateOption;
                 if (modifiedDateRow != null)
@@ -1064,7 +1064,7 @@ namespace App.Models
                     settings.FileModifiedDate = modifiedDateColumn;
                     settings.FolderModifiedDate = modifiedDateColumn;
                 }
-                DataRow createdByRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cpk());
+                DataRow createdByRow = SourceSettings.FieldMappings.FindEntry(Messages.cpk());
                 string createdByColumn, alternateCreatedBy;
                 MetadataSystemUserUpdateOptions createdByOption;
                 if (createdByRow != null)
@@ -1087,7 +1087,7 @@ namespace App.Models
                     settings.AlternateFileCreatedByType = settings.AlternateFileCreatedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                     settings.AlternateFolderCreatedByType = settings.AlternateFolderCreatedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                 }
-                DataRow modifiedByRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.coy());
+                DataRow modifiedByRow = SourceSettings.FieldMappings.FindEntry(Messages.coy());
                 string modifiedByColumn, alternateModifiedBy;
                 MetadataSystemUserUpdateOptions modifiedByOption;
                 if (modifiedByRow != null)
@@ -1106,7 +1106,7 @@ namespace App.Models
                     settings.AlternateFileModifiedByType = settings.AlternateFileModifiedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                     settings.AlternateFolderModifiedByType = settings.AlternateFolderModifiedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                 }
-                DataRow fileContentTypeRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cre());
+                DataRow fileContentTypeRow = SourceSettings.FieldMappings.FindEntry(Messages.cre());
                 string fileContentTypeColumn;
                 MetadataContentTypeOptions fileContentTypeOption;
                 if (fileContentTypeRow != null)
@@ -1117,7 +1117,7 @@ namespace App.Models
                     settings.FileContentTypeOption = fileContentTypeOption;
                     settings.AlternateFileContentType = fileContentTypeRow[Messages.cve()].ToString();
                 }
-                DataRow approvalStatusRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cva());
+                DataRow approvalStatusRow = SourceSettings.FieldMappings.FindEntry(Messages.cva());
                 string approvalStatusColumn;
                 MetadataContentApprovalStatusOptions approvalStatusOption;
                 if (approvalStatusRow != null)
@@ -1131,7 +1131,7 @@ namespace App.Models
                     settings.AlternateFileContentApprovalStatus = approvalStatusRow[Messages.cve()].ToString();
                     settings.AlternateFolderContentApprovalStatus = approvalStatusRow[Messages.cve()].ToString();
                 }
-                DataRow folderContentTypeRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cuz());
+                DataRow folderContentTypeRow = SourceSettings.FieldMappings.FindEntry(Messages.cuz());
                 string folderContentTypeColumn;
                 MetadataContentTypeOptions folderContentTypeOption;
                 if (folderContentTypeRow != null)
@@ -1142,7 +1142,7 @@ namespace App.Models
                     settings.FolderContentTypeOption = folderContentTypeOption;
                     settings.AlternateFolderContentType = folderContentTypeRow[Messages.cve()].ToString();
                 }
-                DataRow approverCommentRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cvb());
+                DataRow approverCommentRow = SourceSettings.FieldMappings.FindEntry(Messages.cvb());
                 string approverCommentColumn;
                 MetadataApproverCommentOptions approverCommentOption;
                 if (approverCommentRow != null)
@@ -1155,7 +1155,7 @@ namespace App.Models
                     settings.FolderApproverCommentsOption = approverCommentOption;
                     settings.AlternateCheckInComments = approverCommentRow[Messages.cve()].ToString();
                 }
-                DataRow checkInCommentRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cvc());
+                DataRow checkInCommentRow = SourceSettings.FieldMappings.FindEntry(Messages.cvc());
                 if (checkInCommentRow != null)
                 {
                     string checkInCommentColumn = checkInCommentRow[Messages.ч()].ToString();
