@@ -13,12 +13,6 @@ namespace App.Models
             get { return Table; }
         }
 
-        /// <summary>Adds a mapping row: option text, source column, destination key, default value.</summary>
-        public void fg(string optionText, string sourceColumn, string destinationKey, string defaultValue)
-        {
-            AddEntry(optionText, sourceColumn, destinationKey, defaultValue);
-        }
-
         public void fh()
         {
             ClearEntries();

@@ -1483,14 +1483,14 @@ namespace App.Models
                 // Only the name row is written from MetadataSettings. An alternate value equal to
                 // Messages.cor() is stored as "". The argument order matches the call below:
                 // option text, source column, destination key, default value.
-                SourceSettings.FieldMappings.fg(ConvertOptionToText(metadata.FileNameOption, 0), metadata.FileName, Messages.љ(), metadata.AlternateFileName == Messages.cor() ? "" : metadata.AlternateFileName);
+                SourceSettings.FieldMappings.AddEntry(ConvertOptionToText(metadata.FileNameOption, 0), metadata.FileName, Messages.љ(), metadata.AlternateFileName == Messages.cor() ? "" : metadata.AlternateFileName);
                 foreach (MappingColumns column in settings.ColumnMapping.Columns)
                 {
                     try
                     {
                         // A column that fails is logged and skipped. The method still returns
                         // true.
-                        SourceSettings.FieldMappings.fg(MappingSettings.GetOptionText(column.type), column.Source, column.Destination, column.DefaultValue);
+                        SourceSettings.FieldMappings.AddEntry(MappingSettings.GetOptionText(column.type), column.Source, column.Destination, column.DefaultValue);
                     }
                     catch (Exception ex)
                     {
