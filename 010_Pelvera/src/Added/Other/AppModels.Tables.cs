@@ -13,11 +13,6 @@ namespace App.Models
             get { return Table; }
         }
 
-        public void fh()
-        {
-            ClearEntries();
-        }
-
         public DataRowCollection fj()
         {
             return GetEntries();

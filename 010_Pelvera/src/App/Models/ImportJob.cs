@@ -1476,7 +1476,7 @@ namespace App.Models
         public bool ApplyMappingSettings(MappingSettings settings)
         {
             // Runs before any fg call.
-            SourceSettings.FieldMappings.fh();
+            SourceSettings.FieldMappings.ClearEntries();
             MetadataSettings metadata = settings.MetadataSettings;
             try
             {
