@@ -12,11 +12,6 @@ namespace App.Models
         {
             get { return Table; }
         }
-
-        public DataRowCollection fj()
-        {
-            return GetEntries();
-        }
     }
 
     public partial class FileNameTable

@@ -1185,7 +1185,7 @@ namespace App.Models
                 // System fields are left out: name, the two dates, the two users, the two content
                 // types, approval status, approver comment and check-in comment. They are compared
                 // case-insensitively, and BuildMetadataSettings handles them instead.
-                foreach (DataRow row in SourceSettings.FieldMappings.fj())
+                foreach (DataRow row in SourceSettings.FieldMappings.GetEntries())
                 {
                     try
                     {
