@@ -788,7 +788,7 @@ namespace BdcFields {
 
             try {
                 if (value != null && value.Trim() != string.Empty) {
-                    if (Context.Eqk0U != null && Context.Eqk0U.dbn) {
+                    if (Context.SiteColumnMapper != null && Context.SiteColumnMapper.dbn) {
 
                         if (TrySplitQualifiedName(value, out InstanceId, out valueName)) {
                             // A cache hit skips the remote query entirely and only logs.
@@ -799,7 +799,7 @@ namespace BdcFields {
                                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bne(), ResourceStrings.bnf(), value);
                             } else {
                                 // Make a Call to Query the List
-                                MMSQuery = Context.Eqk0U.qLDL2Z(Context.Site.czh, Context.deo, Name, InstanceId, valueName, out RetValue);
+                                MMSQuery = Context.SiteColumnMapper.qLDL2Z(Context.Site.czh, Context.deo, Name, InstanceId, valueName, out RetValue);
 
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around
@@ -840,8 +840,8 @@ namespace BdcFields {
         internal string LookupSourceValue(string value) {
             string RetString = string.Empty;
             try {
-                if (fieldContext.Eqk0U != null && fieldContext.Eqk0U.dbn) {
-                    RetString = fieldContext.Eqk0U.aae(value);
+                if (fieldContext.SiteColumnMapper != null && fieldContext.SiteColumnMapper.dbn) {
+                    RetString = fieldContext.SiteColumnMapper.aae(value);
                 }
             } catch (Exception ex) {
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bgc(), ResourceStrings.bnd(), ex.Message);

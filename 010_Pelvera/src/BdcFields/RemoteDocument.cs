@@ -789,10 +789,10 @@ namespace BdcFields
                             error = ResourceStrings.aun() + field.Title + ResourceStrings.atn();
                         else
                         {
-                            // Two resolution paths exist: the Eqk0U service when its dbn flag is
+                            // Two resolution paths exist: the SiteColumnMapper service when its dbn flag is
                             // set, and the field's ResolverState otherwise. If neither is
                             // available, the value is reported as unsupported.
-                            if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn == true)
+                            if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn == true)
                             {
                                 Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails termDetails;
 
@@ -969,7 +969,7 @@ namespace BdcFields
                         }
                         else
                         {
-                            if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn == true)
+                            if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn == true)
                             {
                                 string[] terms;
 
@@ -1200,7 +1200,7 @@ namespace BdcFields
         }
 
         /// <summary>
-        /// Looks a term up by path through the Eqk0U service. With no ь separator, the first
+        /// Looks a term up by path through the SiteColumnMapper service. With no ь separator, the first
         /// candidate found by label is returned. With a separator, a candidate is returned only
         /// when its parent path, with λ turned into ь and KeyField prefixed when the input was,
         /// matches case-insensitively. Any failure returns null.
@@ -1216,7 +1216,7 @@ namespace BdcFields
 
             try
             {
-                if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn == true)
+                if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn == true)
                 {
                     trimmedPath = termPath.Trim();
                     termName = trimmedPath;
@@ -1233,7 +1233,7 @@ namespace BdcFields
 
                     // The lookup key is the last path segment only. Parent matching is done
                     // client-side on the candidates returned, up to limit.
-                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.Eqk0U.zz(new Guid(field.Context.deo), field.Name, termName, limit);
+                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.deo), field.Name, termName, limit);
 
                     if (candidates != null && candidates.Length > 0)
                     {
@@ -1377,7 +1377,7 @@ namespace BdcFields
                         // parentId must parse as a GUID. If KeyField is not a GUID at the top
                         // level, the constructor throws, and the error is rethrown as
                         // ApplicationException.
-                        result = field.Context.Eqk0U.rjzlR(new Guid(field.Context.deo), field.Name, new Guid(parentId), remainingPath, out errorMessage);
+                        result = field.Context.SiteColumnMapper.rjzlR(new Guid(field.Context.deo), field.Name, new Guid(parentId), remainingPath, out errorMessage);
                     }
                 }
                 catch (Exception ex)

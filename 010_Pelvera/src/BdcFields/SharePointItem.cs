@@ -950,7 +950,7 @@ namespace BdcFields
                         {
                             error = ResourceStrings.aun() + field.Title + ResourceStrings.atn();
                         }
-                        else if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn)
+                        else if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn)
                         {
                             // The local term store lookup is tried first. The remote resolver runs
                             // only when nothing was found and the field allows new values, so a
@@ -1117,7 +1117,7 @@ namespace BdcFields
                         {
                             properties.Set(ResourceStrings.aux(), ResourceStrings.asb() + termsText);
                         }
-                        else if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn)
+                        else if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn)
                         {
                             // Empty segments are dropped, so "a;;b" yields two labels. Each label
                             // is resolved on its own and failures are collected, not stopped at.
@@ -1709,7 +1709,7 @@ namespace BdcFields
             string termParent = string.Empty;
             try
             {
-                if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn)
+                if (field.Context.SiteColumnMapper != null && field.Context.SiteColumnMapper.dbn)
                 {
                     trimmed = value.Trim();
                     label = trimmed;
@@ -1723,7 +1723,7 @@ namespace BdcFields
                     }
                     // The id of the list in field.Context must parse as a Guid; otherwise the
                     // catch returns null.
-                    TermDetails[] candidates = field.Context.Eqk0U.zz(new Guid(field.Context.deo), field.Name, label, termOption);
+                    TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.deo), field.Name, label, termOption);
                     if (candidates != null && candidates.Length > 0)
                     {
                         if (hasPath)

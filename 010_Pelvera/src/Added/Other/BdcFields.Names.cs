@@ -84,7 +84,7 @@ namespace BdcFields
 
         /// <summary>The site's column mapper (SiteContext.License), through which the library's managed metadata and
         /// lookup values are resolved.</summary>
-        internal d.ColumnMapper Eqk0U
+        internal d.ColumnMapper SiteColumnMapper
         {
             get { return site.License; }
         }
