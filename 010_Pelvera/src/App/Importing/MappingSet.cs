@@ -84,7 +84,7 @@ namespace App.Importing
 
                 mflXy = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                jwPwW = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                numberMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
                 aem = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
@@ -897,7 +897,7 @@ namespace App.Importing
                                             // mapping.type, compared ignoring case, selects
                                             // exactly one dictionary. awr() goes to aek
                                             // (TextMappings), aws() to aem (DateMappings), awt()
-                                            // to ael (UserMappings), awu() to jwPwW
+                                            // to ael (UserMappings), awu() to numberMappings
                                             // (NumberMappings), awv() to aen (ChoiceMappings) and
                                             // aww() to mflXy (LookupMappings). Each dictionary
                                             // keeps the first field stored for a given mapping
@@ -993,13 +993,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !jwPwW
+                                                    !numberMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    jwPwW
+                                                    numberMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1363,9 +1363,9 @@ namespace App.Importing
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awu(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!jwPwW.ContainsKey(mapping))
+                                                if (!numberMappings.ContainsKey(mapping))
                                                 {
-                                                    jwPwW.Add(mapping, matchedField);
+                                                    numberMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awv(), StringComparison.InvariantCultureIgnoreCase))
@@ -1657,7 +1657,7 @@ namespace App.Importing
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> LookupMappings { get { return mflXy; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> NumberMappings { get { return jwPwW; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> NumberMappings { get { return numberMappings; } }
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> DateMappings { get { return aem; } }
 
