@@ -15,7 +15,7 @@ namespace App.Importing
         private ColumnMappingSettings aet;
         private Dictionary<CacheKey, string> aes;
         private Dictionary<DataColumn, CacheKey> aeo;
-        private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, mflXy;
+        private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, lookupMappings;
         private List<CacheKey> aeg, systemMetadataFields, unmappedItems;
         private Dictionary<string, CacheKey> aep, aer;
         private Dictionary<CacheKey, StringCollection> aeq;

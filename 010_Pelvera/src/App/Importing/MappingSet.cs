@@ -82,7 +82,7 @@ namespace App.Importing
 
                 aek = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                mflXy = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                lookupMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
                 numberMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
@@ -899,7 +899,7 @@ namespace App.Importing
                                             // (TextMappings), aws() to aem (DateMappings), awt()
                                             // to ael (UserMappings), awu() to numberMappings
                                             // (NumberMappings), awv() to aen (ChoiceMappings) and
-                                            // aww() to mflXy (LookupMappings). Each dictionary
+                                            // aww() to lookupMappings (LookupMappings). Each dictionary
                                             // keeps the first field stored for a given mapping
                                             // entry.
                                             if (
@@ -1045,13 +1045,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !mflXy
+                                                    !lookupMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    mflXy
+                                                    lookupMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1377,9 +1377,9 @@ namespace App.Importing
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.aww(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!mflXy.ContainsKey(mapping))
+                                                if (!lookupMappings.ContainsKey(mapping))
                                                 {
-                                                    mflXy.Add(mapping, matchedField);
+                                                    lookupMappings.Add(mapping, matchedField);
                                                 }
                                             }
 
@@ -1655,7 +1655,7 @@ namespace App.Importing
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> ChoiceMappings { get { return aen; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> LookupMappings { get { return mflXy; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> LookupMappings { get { return lookupMappings; } }
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> NumberMappings { get { return numberMappings; } }
 
