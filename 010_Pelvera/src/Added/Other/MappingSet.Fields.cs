@@ -12,7 +12,7 @@ namespace App.Importing
     public partial class MappingSet
     {
         private FileIdentity libraryIdentity;
-        private ColumnMappingSettings aet;
+        private ColumnMappingSettings columnMappingSettings;
         private Dictionary<CacheKey, string> aes;
         private Dictionary<DataColumn, CacheKey> aeo;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, lookupMappings;

@@ -63,9 +63,9 @@ namespace App.Importing
             targetPath = target;
 
 
-            // aet selects the constructor's path and is read without a null check whenever
+            // columnMappingSettings selects the constructor's path and is read without a null check whenever
             // identity is non-null.
-            aet = columnSettings;
+            columnMappingSettings = columnSettings;
 
             mappingSettings = settings;
 
@@ -125,7 +125,7 @@ namespace App.Importing
                     // ColumnMappingMode is tested against 0 only; every other value takes the
                     // mapping path.
                     if (
-                        aet
+                        columnMappingSettings
                             .ColumnMappingMode ==
                         0
                     )
@@ -133,7 +133,7 @@ namespace App.Importing
                         // Every option but ImportSelected matches against the source columns in
                         // this mode.
                         if (
-                            aet
+                            columnMappingSettings
                                 .MetadataImportOption !=
                             Pelvera.Dockit.Importing.Model.MetadataOptions
                                 .ImportSelected
@@ -817,7 +817,7 @@ namespace App.Importing
                         try
                         {
                             if (
-                                aet
+                                columnMappingSettings
                                     .MetadataImportOption ==
                                 Pelvera.Dockit.Importing.Model.MetadataOptions
                                     .ImportSelected
