@@ -13,7 +13,7 @@ namespace App.Importing
     {
         private FileIdentity libraryIdentity;
         private ColumnMappingSettings columnMappingSettings;
-        private Dictionary<CacheKey, string> aes;
+        private Dictionary<CacheKey, string> itemLabels;
         private Dictionary<DataColumn, CacheKey> aeo;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, lookupMappings;
         private List<CacheKey> aeg, systemMetadataFields, unmappedItems;

@@ -52,7 +52,7 @@ namespace App.Importing
 
             targetPath = string.Empty;
 
-            aes = new System.Collections.Generic.Dictionary<CacheKey, string>();
+            itemLabels = new System.Collections.Generic.Dictionary<CacheKey, string>();
 
 
             bool columnsReadFailed = false;
@@ -1633,7 +1633,7 @@ namespace App.Importing
 
         public Dictionary<CacheKey, CacheKey> ItemLinks { get { return itemLinks; } }
 
-        public Dictionary<CacheKey, string> ItemLabels { get { return aes; } }
+        public Dictionary<CacheKey, string> ItemLabels { get { return itemLabels; } }
 
         /// <summary>
         /// The setter swaps the whole dictionary; later AddTermValues calls write into whichever
