@@ -600,11 +600,11 @@ namespace MetadataImport
 						// project.
 						System.IO.File.Copy(OutputWriter.dce,GetTaskFolderPath() + ResourceStrings.azx(),true);
 					}
-					// mil4K is preferred over dcf. Both go to the same target name, so only one of
+					// ReportPathForManualUse is preferred over dcf. Both go to the same target name, so only one of
 					// them is copied.
-					if(System.IO.File.Exists(OutputWriter.mil4K))
+					if(System.IO.File.Exists(OutputWriter.ReportPathForManualUse))
 					{
-						System.IO.File.Copy(OutputWriter.mil4K,GetTaskFolderPath() + ResourceStrings.azy(),true);
+						System.IO.File.Copy(OutputWriter.ReportPathForManualUse,GetTaskFolderPath() + ResourceStrings.azy(),true);
 					}
 					else if(System.IO.File.Exists(OutputWriter.dcf))
 					{

@@ -180,7 +180,7 @@ namespace MetadataImport
     /// (FileEntryTable, ImportJob.ImportWriter) under these projects' names – the entries written to the task's list of
     /// items (DestinationSite/dcc = ExportPath, SetDescription/adk = ExportToFile), read from its log file
     /// (LoadConfiguredDetails/LoadFromFile = LoadFromXml; ConfirmReportPath/dce), its auxiliary file being the error report
-    /// (ReportPathForManualUse/mil4K, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
+    /// (ReportPathForManualUse, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
     /// </summary>
     public class ExportFileHandler : Export.Data.FileEntryTable
     {
@@ -226,11 +226,6 @@ namespace MetadataImport
         }
 
         public string ReportPathForManualUse
-        {
-            get { return AuxiliaryFilePath; }
-        }
-
-        public string mil4K
         {
             get { return AuxiliaryFilePath; }
         }
