@@ -58,7 +58,7 @@ namespace App.IO
 			try
 			{
 				long length = path.Length;
-				if (length < (long)global::g.NativeMethods.ku)
+				if (length < (long)global::g.NativeMethods.MaxPath)
 				{
 					return false;
 				}
@@ -77,7 +77,7 @@ namespace App.IO
 		public static bool IsSystemDirectory(string path)
 		{
 			bool flag;
-			if (path.Length >= global::g.NativeMethods.ku)
+			if (path.Length >= global::g.NativeMethods.MaxPath)
 			{
 				FileAttributes fileAttributes = global::g.NativeMethods.GetFileAttributes(LongPathNative.ToExtendedPath(path));
 				return fileAttributes.HasFlag(FileAttributes.System);
@@ -268,7 +268,7 @@ namespace App.IO
 		/// </summary>
 		internal static void EnsureDirectory(string LongPath)
 		{
-			if (LongPath.Length >= global::g.NativeMethods.ku)
+			if (LongPath.Length >= global::g.NativeMethods.MaxPath)
 			{
 				try
 				{
@@ -301,7 +301,7 @@ namespace App.IO
 		/// </summary>
 		internal static void EnsureDirectory(string LongPath, string CharacterToCheck)
 		{
-			if (LongPath.Length >= global::g.NativeMethods.ku)
+			if (LongPath.Length >= global::g.NativeMethods.MaxPath)
 			{
 				if (!FileSystemHelper.parentDirectoryCreated)
 				{
@@ -361,7 +361,7 @@ namespace App.IO
 
 		internal static void DeleteDirectory(string Name, bool Recursive)
 		{
-			// This uses the threshold kv, not ku. The long-path branch ignores Recursive, and a
+			// This uses the threshold kv, not MaxPath. The long-path branch ignores Recursive, and a
 			// failure is logged and rethrown.
 			if (Name.Length >= global::g.NativeMethods.kv)
 			{
@@ -405,7 +405,7 @@ namespace App.IO
 			string result;
 			try
 			{
-				if (path.Length < global::g.NativeMethods.ku)
+				if (path.Length < global::g.NativeMethods.MaxPath)
 				{
 					return path;
 				}
@@ -493,7 +493,7 @@ namespace App.IO
 			try
 			{
 				string text = DirectoryName + Resources.Messages.bfd() + FileName + FileExtension;
-				if (text.Length >= global::g.NativeMethods.ku)
+				if (text.Length >= global::g.NativeMethods.MaxPath)
 				{
 					string extendedPath = LongPathNative.ToExtendedPath(DirectoryName);
 					if (global::g.NativeMethods.le(extendedPath, null, 0) > 0u)
@@ -540,7 +540,7 @@ namespace App.IO
 			bool result = false;
 			try
 			{
-				if (psDirectory.Length >= global::g.NativeMethods.ku)
+				if (psDirectory.Length >= global::g.NativeMethods.MaxPath)
 				{
 					bool flag = LongPathNative.TryIsDirectory(psDirectory, out result);
 					result = (flag && result);

@@ -652,12 +652,12 @@ namespace App.IO
             ExtensnPath = string.Empty;
             try
             {
-                // Only the first ku characters are shortened; the rest is put back unchanged after
+                // Only the first MaxPath characters are shortened; the rest is put back unchanged after
                 // the short part.
-                if (ConvertedPath.Length >= NativeMethods.ku)
+                if (ConvertedPath.Length >= NativeMethods.MaxPath)
                 {
-                    AbsPath = ConvertedPath.Substring(0, NativeMethods.ku);
-                    ExtensnPath = ConvertedPath.Substring(NativeMethods.ku);
+                    AbsPath = ConvertedPath.Substring(0, NativeMethods.MaxPath);
+                    ExtensnPath = ConvertedPath.Substring(NativeMethods.MaxPath);
                 }
                 else
                 {
@@ -787,9 +787,9 @@ namespace App.IO
         {
             try
             {
-                // Paths at or over ku are returned as given, because GetFullPath may reject them
+                // Paths at or over MaxPath are returned as given, because GetFullPath may reject them
                 // as too long.
-                if (FilePath.Length >= NativeMethods.ku)
+                if (FilePath.Length >= NativeMethods.MaxPath)
                 {
                     return FilePath;
                 }

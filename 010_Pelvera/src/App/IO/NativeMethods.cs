@@ -13,7 +13,7 @@ namespace g
     internal static class NativeMethods
     {
         /// <summary>MAX_PATH: paths this long or longer take the extended (\\?\) form.</summary>
-        internal const int ku = 260;
+        internal const int MaxPath = 260;
 
         /// <summary>The longest directory path the plain calls accept (MAX_PATH less room for an 8.3 name).</summary>
         internal const int kv = 248;
