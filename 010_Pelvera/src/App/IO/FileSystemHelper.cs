@@ -361,9 +361,9 @@ namespace App.IO
 
 		internal static void DeleteDirectory(string Name, bool Recursive)
 		{
-			// This uses the threshold kv, not MaxPath. The long-path branch ignores Recursive, and a
+			// This uses the threshold MaxDirectoryPath, not MaxPath. The long-path branch ignores Recursive, and a
 			// failure is logged and rethrown.
-			if (Name.Length >= global::g.NativeMethods.kv)
+			if (Name.Length >= global::g.NativeMethods.MaxDirectoryPath)
 			{
 				if (!global::g.NativeMethods.lh(LongPathNative.ToExtendedPath(Name)))
 				{

@@ -46,7 +46,7 @@ namespace App.IO
 
             // Paths at or over the length limit skip FileInfo and read attributes through the
             // extended path form; this branch does not log and does not catch errors.
-            if (FilePath.Length >= NativeMethods.kv)
+            if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
             {
                 FileAttributes Fa;
                 // This call throws when FilePath is null, because Length is read before any null
@@ -153,7 +153,7 @@ namespace App.IO
             {
                 // Paths under the limit are returned unchanged; longer ones keep the file name and
                 // replace the parent folder with its short form.
-                if (LongPath.Length >= NativeMethods.kv)
+                if (LongPath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     string ShortPath = string.Empty;
                     string Buffer = string.Empty;
@@ -232,7 +232,7 @@ namespace App.IO
             long Len = 0;
             try
             {
-                if (FilePath.Length >= NativeMethods.kv)
+                if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     NativeMethods.FileInformation Wfad;
                     using (NativeMethods.NativeFileHandle Handle = NativeMethods.EENMA(LongPathNative.ToExtendedPath(FilePath), out Wfad))
@@ -701,7 +701,7 @@ namespace App.IO
             try
             {
                 long FileValue = FilePath.Length;
-                if (FileValue < NativeMethods.kv)
+                if (FileValue < NativeMethods.MaxDirectoryPath)
                 {
                     return false;
                 }
@@ -724,7 +724,7 @@ namespace App.IO
             {
                 // Long paths use the native delete with the extended form, and a failure is
                 // logged, not thrown.
-                if (FilePath.Length >= NativeMethods.kv)
+                if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     if (!NativeMethods.lg(LongPathNative.ToExtendedPath(FilePath)))
                     {
@@ -749,7 +749,7 @@ namespace App.IO
             bool IsFileSystemFile = false;
             try
             {
-                if (FilePath.Length >= NativeMethods.kv)
+                if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     bool blnDir = false;
                     IsFileSystemFile = LongPathNative.TryIsDirectory(FilePath, out blnDir);

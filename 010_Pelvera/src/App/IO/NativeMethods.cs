@@ -16,7 +16,7 @@ namespace g
         internal const int MaxPath = 260;
 
         /// <summary>The longest directory path the plain calls accept (MAX_PATH less room for an 8.3 name).</summary>
-        internal const int kv = 248;
+        internal const int MaxDirectoryPath = 248;
 
         /// <summary>2^32: joins the high and low halves of a file size.</summary>
         internal const long kw = 4294967296L;
