@@ -253,9 +253,9 @@ namespace App.IO
                         if (LargeFileVal < 0)
                         {
                             // A negative low part means the unsigned 32-bit value went negative as
-                            // a long, so adding kw brings it back into range; the high part is
-                            // scaled by kw.
-                            Len = NativeMethods.kw * SmallFileVal + (NativeMethods.kw + LargeFileVal);
+                            // a long, so adding SizeHighMultiplier brings it back into range; the high part is
+                            // scaled by SizeHighMultiplier.
+                            Len = NativeMethods.SizeHighMultiplier * SmallFileVal + (NativeMethods.SizeHighMultiplier + LargeFileVal);
                         }
                         else
                         {
@@ -294,7 +294,7 @@ namespace App.IO
 
                         if (LargeFileVal < 0)
                         {
-                            Len = NativeMethods.kw * SmallFileVal + (NativeMethods.kw + LargeFileVal);
+                            Len = NativeMethods.SizeHighMultiplier * SmallFileVal + (NativeMethods.SizeHighMultiplier + LargeFileVal);
                         }
                         else
                         {
@@ -352,7 +352,7 @@ namespace App.IO
                 long Len = 0;
                 if (LargeFileVal < 0)
                 {
-                    Len = NativeMethods.kw * SmallFileVal + (NativeMethods.kw + LargeFileVal);
+                    Len = NativeMethods.SizeHighMultiplier * SmallFileVal + (NativeMethods.SizeHighMultiplier + LargeFileVal);
                 }
                 else
                 {

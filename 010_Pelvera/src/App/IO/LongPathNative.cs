@@ -198,7 +198,7 @@ namespace App.IO
 							// negative is corrected before it is combined with the high half.
 							if (sizeLow < 0L)
 							{
-								fileSize += g.NativeMethods.kw * sizeHigh + (g.NativeMethods.kw + sizeLow);
+								fileSize += g.NativeMethods.SizeHighMultiplier * sizeHigh + (g.NativeMethods.SizeHighMultiplier + sizeLow);
 							}
 							else
 							{

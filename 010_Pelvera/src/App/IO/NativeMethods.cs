@@ -19,7 +19,7 @@ namespace g
         internal const int MaxDirectoryPath = 248;
 
         /// <summary>2^32: joins the high and low halves of a file size.</summary>
-        internal const long kw = 4294967296L;
+        internal const long SizeHighMultiplier = 4294967296L;
 
         /// <summary>The separators trimmed from the front of a UNC path before its extended prefix is added.</summary>
         internal static readonly char[] kz = { '\\' };
