@@ -25,7 +25,7 @@ namespace App.IO
 				Uri uri = new Uri(path);
 				if (uri.IsUnc)
 				{
-					path = path.TrimStart(g.NativeMethods.kz);
+					path = path.TrimStart(g.NativeMethods.UncLeadingSeparators);
 					return Resources.Messages.dad() + path;
 				}
 			}
@@ -328,7 +328,7 @@ namespace App.IO
 				Uri uri = new Uri(path);
 				if (uri.IsUnc)
 				{
-					path = path.TrimStart(g.NativeMethods.kz);
+					path = path.TrimStart(g.NativeMethods.UncLeadingSeparators);
 					return Resources.Messages.dad() + path;
 				}
 			}

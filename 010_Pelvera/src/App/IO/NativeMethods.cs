@@ -22,7 +22,7 @@ namespace g
         internal const long SizeHighMultiplier = 4294967296L;
 
         /// <summary>The separators trimmed from the front of a UNC path before its extended prefix is added.</summary>
-        internal static readonly char[] kz = { '\\' };
+        internal static readonly char[] UncLeadingSeparators = { '\\' };
 
         [Flags]
         internal enum FileAccess : uint
