@@ -31,11 +31,11 @@ namespace App.IO
 		public static string GetFullPath(string path)
 		{
 			StringBuilder stringBuilder = new StringBuilder(path.Length + 1);
-			uint num = global::g.NativeMethods.LHVef(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
+			uint num = global::g.NativeMethods.GetFullPathName(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
 			if (num > stringBuilder.Capacity)
 			{
 				stringBuilder.Capacity = (int)num;
-				num = global::g.NativeMethods.LHVef(path, num, stringBuilder, IntPtr.Zero);
+				num = global::g.NativeMethods.GetFullPathName(path, num, stringBuilder, IntPtr.Zero);
 			}
 			return stringBuilder.ToString();
 		}

@@ -388,11 +388,11 @@ namespace App.IO
 			StringBuilder stringBuilder = new StringBuilder(path.Length + 1);
 			// The first call uses a buffer sized to the input. If the result needs more room, the
 			// call returns the required size, and the call is repeated with that capacity.
-			uint num = g.NativeMethods.LHVef(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
+			uint num = g.NativeMethods.GetFullPathName(path, (uint)stringBuilder.Capacity, stringBuilder, IntPtr.Zero);
 			if (num > stringBuilder.Capacity)
 			{
 				stringBuilder.Capacity = (int)num;
-				num = g.NativeMethods.LHVef(path, num, stringBuilder, IntPtr.Zero);
+				num = g.NativeMethods.GetFullPathName(path, num, stringBuilder, IntPtr.Zero);
 			}
 			// Zero means the native resolution failed, so the last Win32 error is thrown.
 			if (num == 0u)

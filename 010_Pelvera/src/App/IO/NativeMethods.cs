@@ -63,7 +63,7 @@ namespace g
         }
 
         [DllImport("kernel32.dll", EntryPoint = "GetFullPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern uint LHVef(string lpFileName, uint nBufferLength, StringBuilder lpBuffer, IntPtr lpFilePart);
+        internal static extern uint GetFullPathName(string lpFileName, uint nBufferLength, StringBuilder lpBuffer, IntPtr lpFilePart);
 
         [DllImport("kernel32.dll", EntryPoint = "GetFileAttributesW", CharSet = CharSet.Unicode, SetLastError = true)]
         internal static extern FileAttributes GetFileAttributes(string lpFileName);
