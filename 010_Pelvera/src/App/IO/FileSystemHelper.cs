@@ -272,7 +272,7 @@ namespace App.IO
 			{
 				try
 				{
-					if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
+					if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.CreateDirectory(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
 					{
 						int lastWin32Error = Marshal.GetLastWin32Error();
 						Win32Exception ex = new Win32Exception(lastWin32Error);
@@ -311,7 +311,7 @@ namespace App.IO
 					{
 						text = text.Remove(num);
 					}
-					if (!FileSystemHelper.DirectoryExists(text) && !global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(text), IntPtr.Zero))
+					if (!FileSystemHelper.DirectoryExists(text) && !global::g.NativeMethods.CreateDirectory(LongPathNative.ToExtendedPath(text), IntPtr.Zero))
 					{
 						try
 						{
@@ -337,7 +337,7 @@ namespace App.IO
 					FileSystemHelper.parentDirectoryCreated = true;
 				}
 				// The leaf is created only when it does not already exist.
-				if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
+				if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.CreateDirectory(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
 				{
 					try
 					{

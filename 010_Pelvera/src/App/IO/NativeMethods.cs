@@ -70,7 +70,7 @@ namespace g
 
         [DllImport("kernel32.dll", EntryPoint = "CreateDirectoryW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lDpGfZ(string lpPathName, IntPtr lpSecurityAttributes);
+        internal static extern bool CreateDirectory(string lpPathName, IntPtr lpSecurityAttributes);
 
         [DllImport("kernel32.dll", EntryPoint = "RemoveDirectoryW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
