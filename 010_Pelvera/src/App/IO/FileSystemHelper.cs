@@ -365,7 +365,7 @@ namespace App.IO
 			// failure is logged and rethrown.
 			if (Name.Length >= global::g.NativeMethods.MaxDirectoryPath)
 			{
-				if (!global::g.NativeMethods.lh(LongPathNative.ToExtendedPath(Name)))
+				if (!global::g.NativeMethods.RemoveDirectory(LongPathNative.ToExtendedPath(Name)))
 				{
 					try
 					{
