@@ -726,7 +726,7 @@ namespace App.IO
                 // logged, not thrown.
                 if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
-                    if (!NativeMethods.lg(LongPathNative.ToExtendedPath(FilePath)))
+                    if (!NativeMethods.DeleteFile(LongPathNative.ToExtendedPath(FilePath)))
                     {
                         int ErrorCode = Marshal.GetLastWin32Error();
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.bpe(), Resources.Messages.daw(), new Win32Exception(ErrorCode).Message);

@@ -78,7 +78,7 @@ namespace g
 
         [DllImport("kernel32.dll", EntryPoint = "DeleteFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lg(string lpFileName);
+        internal static extern bool DeleteFile(string lpFileName);
 
         [DllImport("kernel32.dll", EntryPoint = "GetShortPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
         internal static extern uint le(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
