@@ -410,11 +410,11 @@ namespace App.IO
 					return path;
 				}
 				string extendedPath = Resources.Messages.daf() + path;
-				if (global::g.NativeMethods.le(extendedPath, null, 0) > 0u)
+				if (global::g.NativeMethods.GetShortPathName(extendedPath, null, 0) > 0u)
 				{
-					uint requiredLength = global::g.NativeMethods.le(extendedPath, null, 0);
+					uint requiredLength = global::g.NativeMethods.GetShortPathName(extendedPath, null, 0);
 					char[] buffer = new char[requiredLength];
-					global::g.NativeMethods.le(extendedPath, buffer, buffer.Length);
+					global::g.NativeMethods.GetShortPathName(extendedPath, buffer, buffer.Length);
 					// The first four characters, the prefix added above, are dropped. The text is
 					// then cut at the last NUL. Any failure returns the original path.
 					string trimmedPath = new string(buffer).Substring(4);
@@ -496,12 +496,12 @@ namespace App.IO
 				if (text.Length >= global::g.NativeMethods.MaxPath)
 				{
 					string extendedPath = LongPathNative.ToExtendedPath(DirectoryName);
-					if (global::g.NativeMethods.le(extendedPath, null, 0) > 0u)
+					if (global::g.NativeMethods.GetShortPathName(extendedPath, null, 0) > 0u)
 					{
 						string directoryPath = string.Empty;
-						uint requiredLength = global::g.NativeMethods.le(extendedPath, null, 0);
+						uint requiredLength = global::g.NativeMethods.GetShortPathName(extendedPath, null, 0);
 						char[] buffer = new char[requiredLength];
-						global::g.NativeMethods.le(extendedPath, buffer, buffer.Length);
+						global::g.NativeMethods.GetShortPathName(extendedPath, buffer, buffer.Length);
 						// The first four characters, the prefix, are dropped before the directory
 						// is joined to the file name.
 						string trimmedPath = new string(buffer).Substring(4);

@@ -177,11 +177,11 @@ namespace App.IO
                     // The first call with a null buffer asks only for the required length; zero
                     // means failure, and the Win32 error is read right after it so nothing can
                     // overwrite it.
-                    uint ShortPathLength = NativeMethods.le(ShortPath, null, 0);
+                    uint ShortPathLength = NativeMethods.GetShortPathName(ShortPath, null, 0);
                     if (ShortPathLength > 0)
                     {
                         char[] CharShortPath = new char[ShortPathLength];
-                        NativeMethods.le(ShortPath, CharShortPath, CharShortPath.Length);
+                        NativeMethods.GetShortPathName(ShortPath, CharShortPath, CharShortPath.Length);
                         ShortPath = new string(CharShortPath);
                         // The buffer may end in a terminating null, which is cut off before the
                         // path is joined to the file name.
@@ -670,9 +670,9 @@ namespace App.IO
                 ExtensnPath = AbsPath.Substring(Added) + ExtensnPath;
                 // This length is not checked for zero, so a failed lookup gives an empty short
                 // part followed by the suffix.
-                uint ConvertedBufferStringLength = NativeMethods.le(NetworkLongPath, null, 0);
+                uint ConvertedBufferStringLength = NativeMethods.GetShortPathName(NetworkLongPath, null, 0);
                 char[] LongPathBuffer = new char[ConvertedBufferStringLength];
-                NativeMethods.le(NetworkLongPath, LongPathBuffer, LongPathBuffer.Length);
+                NativeMethods.GetShortPathName(NetworkLongPath, LongPathBuffer, LongPathBuffer.Length);
                 NetworkLongPath = new string(LongPathBuffer);
                 int intNullCaharacterIndex = NetworkLongPath.LastIndexOf('\0');
                 if (intNullCaharacterIndex > -1)

@@ -81,7 +81,7 @@ namespace g
         internal static extern bool DeleteFile(string lpFileName);
 
         [DllImport("kernel32.dll", EntryPoint = "GetShortPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern uint le(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
+        internal static extern uint GetShortPathName(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
 
         [DllImport("kernel32.dll", EntryPoint = "GetLongPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
         internal static extern uint lb(string lpszShortPath, StringBuilder lpszLongPath, int cchBuffer);
