@@ -448,7 +448,7 @@ namespace App.IO
 			StringBuilder stringBuilder = new StringBuilder(255);
 			global::g.ac.ly(fileName, stringBuilder, stringBuilder.Capacity);
 			fileName = stringBuilder.ToString();
-			uint num = global::g.NativeMethods.lb(fileName, stringBuilder, stringBuilder.Capacity);
+			uint num = global::g.NativeMethods.GetLongPathName(fileName, stringBuilder, stringBuilder.Capacity);
 			if (num > 0u && (long)num < stringBuilder.Capacity)
 			{
 				// Only the first character is lower-cased, which typically lowers the drive
@@ -459,7 +459,7 @@ namespace App.IO
 			if (num > 0u)
 			{
 				stringBuilder = new StringBuilder((int)num);
-				num = global::g.NativeMethods.lb(fileName, stringBuilder, stringBuilder.Capacity);
+				num = global::g.NativeMethods.GetLongPathName(fileName, stringBuilder, stringBuilder.Capacity);
 				stringBuilder[0] = char.ToLower(stringBuilder[0]);
 				return stringBuilder.ToString(0, (int)num);
 			}

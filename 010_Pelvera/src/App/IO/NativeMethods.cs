@@ -84,7 +84,7 @@ namespace g
         internal static extern uint GetShortPathName(string lpszLongPath, [Out] char[] lpszShortPath, int cchBuffer);
 
         [DllImport("kernel32.dll", EntryPoint = "GetLongPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern uint lb(string lpszShortPath, StringBuilder lpszLongPath, int cchBuffer);
+        internal static extern uint GetLongPathName(string lpszShortPath, StringBuilder lpszLongPath, int cchBuffer);
 
         [DllImport("kernel32.dll", EntryPoint = "MoveFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
