@@ -44,7 +44,7 @@ namespace App.IO
 		{
 			string fullSourcePath = LongPathNative.GetFullPath(sourcePath, Resources.Messages.daj());
 			string fullDestinationPath = LongPathNative.GetFullPath(destinationPath, Resources.Messages.daj());
-			if (!g.NativeMethods.ld(fullSourcePath, fullDestinationPath))
+			if (!g.NativeMethods.MoveFile(fullSourcePath, fullDestinationPath))
 			{
 				throw LongPathNative.CreateLastException();
 			}

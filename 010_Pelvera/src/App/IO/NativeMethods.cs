@@ -88,7 +88,7 @@ namespace g
 
         [DllImport("kernel32.dll", EntryPoint = "MoveFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool ld(string lpExistingFileName, string lpNewFileName);
+        internal static extern bool MoveFile(string lpExistingFileName, string lpNewFileName);
 
         [DllImport("kernel32.dll", EntryPoint = "CopyFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
