@@ -58,7 +58,7 @@ namespace App.IO
 		{
 			sourcePath = LongPathNative.GetFullPath(sourcePath, Resources.Messages.daj());
 			destinationPath = LongPathNative.GetFullPath(destinationPath, Resources.Messages.daj());
-			if (!g.NativeMethods.lc(sourcePath, destinationPath, !overwrite))
+			if (!g.NativeMethods.CopyFile(sourcePath, destinationPath, !overwrite))
 			{
 				throw LongPathNative.CreateLastException();
 			}
