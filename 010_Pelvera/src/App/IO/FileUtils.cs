@@ -235,7 +235,7 @@ namespace App.IO
                 if (FilePath.Length >= NativeMethods.MaxDirectoryPath)
                 {
                     NativeMethods.FileInformation Wfad;
-                    using (NativeMethods.NativeFileHandle Handle = NativeMethods.EENMA(LongPathNative.ToExtendedPath(FilePath), out Wfad))
+                    using (NativeMethods.NativeFileHandle Handle = NativeMethods.FindFirstFile(LongPathNative.ToExtendedPath(FilePath), out Wfad))
                     {
                         // The error code is read before any other call, so the Win32 error belongs
                         // to this lookup.
@@ -279,7 +279,7 @@ namespace App.IO
                     {
                         NativeMethods.FileInformation Wfad;
                         NativeMethods.NativeFileHandle Handle;
-                        using (Handle = NativeMethods.EENMA(LongPathNative.ToExtendedPath(FilePath), out Wfad))
+                        using (Handle = NativeMethods.FindFirstFile(LongPathNative.ToExtendedPath(FilePath), out Wfad))
                         {
                             int ErrorCode = Marshal.GetLastWin32Error();
                             if (Handle.IsInvalid)
@@ -327,7 +327,7 @@ namespace App.IO
             try
             {
                 NativeMethods.FileInformation Wfad;
-                using (NativeMethods.NativeFileHandle Handle = NativeMethods.EENMA(LongPathNative.ToExtendedPath(FilePath), out Wfad))
+                using (NativeMethods.NativeFileHandle Handle = NativeMethods.FindFirstFile(LongPathNative.ToExtendedPath(FilePath), out Wfad))
                 {
                     int ErrorCode = Marshal.GetLastWin32Error();
                     // An invalid handle is only logged and the method goes on, so the result is

@@ -138,7 +138,7 @@ namespace App.IO
 		/// </summary>
 		private static g.NativeMethods.NativeFileHandle FindFirst(string path, out g.NativeMethods.FileInformation findData)
 		{
-			g.NativeMethods.NativeFileHandle handle = g.NativeMethods.EENMA(path, out findData);
+			g.NativeMethods.NativeFileHandle handle = g.NativeMethods.FindFirstFile(path, out findData);
 			if (handle.IsInvalid)
 			{
 				int lastWin32Error = Marshal.GetLastWin32Error();

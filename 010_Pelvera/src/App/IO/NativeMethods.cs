@@ -95,7 +95,7 @@ namespace g
         internal static extern bool CopyFile(string lpExistingFileName, string lpNewFileName, [MarshalAs(UnmanagedType.Bool)] bool bFailIfExists);
 
         [DllImport("kernel32.dll", EntryPoint = "FindFirstFileW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern NativeFileHandle EENMA(string lpFileName, out FileInformation lpFindFileData);
+        internal static extern NativeFileHandle FindFirstFile(string lpFileName, out FileInformation lpFindFileData);
 
         [DllImport("kernel32.dll", EntryPoint = "FindNextFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
