@@ -207,7 +207,7 @@ namespace App.IO
 						}
 					}
 				}
-				while (g.NativeMethods.lj(handle, out findData));
+				while (g.NativeMethods.FindNextFile(handle, out findData));
 				// The loop ends when the find-next call fails. Error 18 (no more files) is the
 				// normal end; any other code throws.
 				int lastWin32Error = Marshal.GetLastWin32Error();

@@ -99,7 +99,7 @@ namespace g
 
         [DllImport("kernel32.dll", EntryPoint = "FindNextFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        internal static extern bool lj(NativeFileHandle hFindFile, out FileInformation lpFindFileData);
+        internal static extern bool FindNextFile(NativeFileHandle hFindFile, out FileInformation lpFindFileData);
 
         [DllImport("kernel32.dll", SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
