@@ -270,7 +270,7 @@ namespace App.IO
 		{
 			// The system message text is limited to 512 characters.
 			StringBuilder stringBuilder = new StringBuilder(512);
-			g.NativeMethods.dU7MH(12800, IntPtr.Zero, errorCode, 0, stringBuilder, stringBuilder.Capacity, IntPtr.Zero);
+			g.NativeMethods.FormatMessage(12800, IntPtr.Zero, errorCode, 0, stringBuilder, stringBuilder.Capacity, IntPtr.Zero);
 			return stringBuilder.ToString();
 		}
 
