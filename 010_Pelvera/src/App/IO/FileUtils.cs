@@ -16,7 +16,7 @@ namespace App.IO
         public static string FormatByteSize(long FileSize)
         {
             System.Text.StringBuilder StrBuilder = new System.Text.StringBuilder(11);
-            NativeMethods.lm(FileSize, StrBuilder, StrBuilder.Capacity);
+            NativeMethods.StrFormatByteSize(FileSize, StrBuilder, StrBuilder.Capacity);
             return StrBuilder.ToString();
         }
 

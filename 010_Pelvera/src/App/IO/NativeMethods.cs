@@ -109,7 +109,7 @@ namespace g
         internal static extern int FormatMessage(int dwFlags, IntPtr lpSource, int dwMessageId, int dwLanguageId, StringBuilder lpBuffer, int nSize, IntPtr vaListArguments);
 
         [DllImport("shlwapi.dll", EntryPoint = "StrFormatByteSizeW", CharSet = CharSet.Unicode)]
-        internal static extern IntPtr lm(long qdw, StringBuilder pszBuf, int cchBuf);
+        internal static extern IntPtr StrFormatByteSize(long qdw, StringBuilder pszBuf, int cchBuf);
 
         /// <summary>The HRESULT of a Win32 error code (HRESULT_FROM_WIN32).</summary>
         internal static int lk(int errorCode)
