@@ -262,7 +262,7 @@ namespace App.IO
 			case 123:
 				return new ArgumentException(message, paramName);
 			default:
-				return new IOException(message, g.NativeMethods.lk(errorCode));
+				return new IOException(message, g.NativeMethods.HResultFromWin32(errorCode));
 			}
 		}
 

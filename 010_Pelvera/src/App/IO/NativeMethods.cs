@@ -112,7 +112,7 @@ namespace g
         internal static extern IntPtr StrFormatByteSize(long qdw, StringBuilder pszBuf, int cchBuf);
 
         /// <summary>The HRESULT of a Win32 error code (HRESULT_FROM_WIN32).</summary>
-        internal static int lk(int errorCode)
+        internal static int HResultFromWin32(int errorCode)
         {
             return errorCode <= 0 ? errorCode : unchecked((int)0x80070000 | (errorCode & 0xFFFF));
         }
