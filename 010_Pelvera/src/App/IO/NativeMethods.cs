@@ -124,7 +124,7 @@ namespace g
         internal static extern SafeFileHandle CreateFile(string lpFileName, NativeMethods.FileAccess dwDesiredAccess, uint dwShareMode, IntPtr lpSecurityAttributes, uint dwCreationDisposition, uint dwFlagsAndAttributes, IntPtr hTemplateFile);
 
         [DllImport("kernel32.dll", EntryPoint = "GetShortPathNameW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern uint ly(string lpszLongPath, StringBuilder lpszShortPath, int cchBuffer);
+        internal static extern uint GetShortPathName(string lpszLongPath, StringBuilder lpszShortPath, int cchBuffer);
 
         /// <summary>
         /// Counts the files and folders under a folder, to the given depth (-1: every level, 0: the folder's own
