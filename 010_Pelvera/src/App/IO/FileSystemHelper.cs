@@ -19,9 +19,9 @@ namespace App.IO
 		{
 			if (searchOption == SearchOption.AllDirectories)
 			{
-				return global::g.ac.mb(path, -1, out fileCount, out directoryCount);
+				return global::g.ac.GetFolderSize(path, -1, out fileCount, out directoryCount);
 			}
-			return global::g.ac.mb(path, 0, out fileCount, out directoryCount);
+			return global::g.ac.GetFolderSize(path, 0, out fileCount, out directoryCount);
 		}
 
 		/// <summary>

@@ -1,7 +1,7 @@
 // Win32 declarations and helpers that the long-path file helpers of App.IO call (g.NativeMethods, g.ac); the
 // first commit calls them and does not hold them. Written from their callers: each maps to the kernel32/shlwapi
 // function its call site implies. They run on Windows; under Mono the helpers take them only for paths past
-// MAX_PATH. ac.mb (counting a folder's content) is managed code.
+// MAX_PATH. ac.GetFolderSize (counting a folder's content) is managed code.
 using System;
 using System.IO;
 using System.Runtime.InteropServices;
@@ -130,7 +130,7 @@ namespace g
         /// Counts the files and folders under a folder, to the given depth (-1: every level, 0: the folder's own
         /// entries), and returns the total size of the files.
         /// </summary>
-        internal static long mb(string path, int depth, out int fileCount, out int directoryCount)
+        internal static long GetFolderSize(string path, int depth, out int fileCount, out int directoryCount)
         {
             fileCount = 0;
             directoryCount = 0;
@@ -147,7 +147,7 @@ namespace g
                 if (depth != 0)
                 {
                     int files, directories;
-                    size += mb(child.FullName, depth < 0 ? depth : depth - 1, out files, out directories);
+                    size += GetFolderSize(child.FullName, depth < 0 ? depth : depth - 1, out files, out directories);
                     fileCount += files;
                     directoryCount += directories;
                 }
