@@ -178,9 +178,9 @@ namespace App.IO
 					fileName = findData.lt;
 					// Entries carrying the System attribute are skipped unless includeSystem is
 					// true.
-					if (includeSystem || (findData.ln & FileAttributes.System) != FileAttributes.System)
+					if (includeSystem || (findData.dwFileAttributes & FileAttributes.System) != FileAttributes.System)
 					{
-						if (LongPathNative.IsDirectoryAttribute(findData.ln))
+						if (LongPathNative.IsDirectoryAttribute(findData.dwFileAttributes))
 						{
 							// The special directory names are always excluded so that callers
 							// never recurse into themselves or their parent.

@@ -35,7 +35,7 @@ namespace g
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]
         internal struct FileInformation
         {
-            internal FileAttributes ln;
+            internal FileAttributes dwFileAttributes;
             internal System.Runtime.InteropServices.ComTypes.FILETIME lo;
             internal System.Runtime.InteropServices.ComTypes.FILETIME lp;
             internal System.Runtime.InteropServices.ComTypes.FILETIME klsIE;
