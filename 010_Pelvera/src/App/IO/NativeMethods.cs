@@ -36,7 +36,7 @@ namespace g
         internal struct FileInformation
         {
             internal FileAttributes dwFileAttributes;
-            internal System.Runtime.InteropServices.ComTypes.FILETIME lo;
+            internal System.Runtime.InteropServices.ComTypes.FILETIME ftCreationTime;
             internal System.Runtime.InteropServices.ComTypes.FILETIME lp;
             internal System.Runtime.InteropServices.ComTypes.FILETIME klsIE;
             internal int lq;
