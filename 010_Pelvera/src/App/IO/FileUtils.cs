@@ -344,7 +344,7 @@ namespace App.IO
                 // Each FILETIME is joined from its high and low 32-bit halves into one 64-bit
                 // value and converted to local time.
                 FileDate.CreationTime = DateTime.FromFileTime(((long)Wfad.ftCreationTime.dwHighDateTime << 32) + Wfad.ftCreationTime.dwLowDateTime);
-                FileDate.LastAccessTime = DateTime.FromFileTime(((long)Wfad.lp.dwHighDateTime << 32) + Wfad.lp.dwLowDateTime);
+                FileDate.LastAccessTime = DateTime.FromFileTime(((long)Wfad.ftLastAccessTime.dwHighDateTime << 32) + Wfad.ftLastAccessTime.dwLowDateTime);
                 FileDate.ModifyTime = DateTime.FromFileTime(((long)Wfad.klsIE.dwHighDateTime << 32) + Wfad.klsIE.dwLowDateTime);
                 FileDate.FileAttributes = Wfad.lt;
                 FileDate.FileSharingStatus = Wfad.lu;

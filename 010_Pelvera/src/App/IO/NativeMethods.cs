@@ -37,7 +37,7 @@ namespace g
         {
             internal FileAttributes dwFileAttributes;
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftCreationTime;
-            internal System.Runtime.InteropServices.ComTypes.FILETIME lp;
+            internal System.Runtime.InteropServices.ComTypes.FILETIME ftLastAccessTime;
             internal System.Runtime.InteropServices.ComTypes.FILETIME klsIE;
             internal int lq;
             internal int lr;
