@@ -345,7 +345,7 @@ namespace App.IO
                 // value and converted to local time.
                 FileDate.CreationTime = DateTime.FromFileTime(((long)Wfad.ftCreationTime.dwHighDateTime << 32) + Wfad.ftCreationTime.dwLowDateTime);
                 FileDate.LastAccessTime = DateTime.FromFileTime(((long)Wfad.ftLastAccessTime.dwHighDateTime << 32) + Wfad.ftLastAccessTime.dwLowDateTime);
-                FileDate.ModifyTime = DateTime.FromFileTime(((long)Wfad.klsIE.dwHighDateTime << 32) + Wfad.klsIE.dwLowDateTime);
+                FileDate.ModifyTime = DateTime.FromFileTime(((long)Wfad.ftLastWriteTime.dwHighDateTime << 32) + Wfad.ftLastWriteTime.dwLowDateTime);
                 FileDate.FileAttributes = Wfad.lt;
                 FileDate.FileSharingStatus = Wfad.lu;
 

@@ -38,7 +38,7 @@ namespace g
             internal FileAttributes dwFileAttributes;
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftCreationTime;
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftLastAccessTime;
-            internal System.Runtime.InteropServices.ComTypes.FILETIME klsIE;
+            internal System.Runtime.InteropServices.ComTypes.FILETIME ftLastWriteTime;
             internal int lq;
             internal int lr;
             internal int reserved0;
