@@ -248,7 +248,7 @@ namespace App.IO
                     }
                     {
                         long LargeFileVal = Wfad.lr;
-                        long SmallFileVal = Wfad.lq;
+                        long SmallFileVal = Wfad.nFileSizeHigh;
 
                         if (LargeFileVal < 0)
                         {
@@ -290,7 +290,7 @@ namespace App.IO
                         }
 
                         long LargeFileVal = Wfad.lr;
-                        long SmallFileVal = Wfad.lq;
+                        long SmallFileVal = Wfad.nFileSizeHigh;
 
                         if (LargeFileVal < 0)
                         {
@@ -339,7 +339,7 @@ namespace App.IO
                 }
 
                 long LargeFileVal = Wfad.lr;
-                long SmallFileVal = Wfad.lq;
+                long SmallFileVal = Wfad.nFileSizeHigh;
 
                 // Each FILETIME is joined from its high and low 32-bit halves into one 64-bit
                 // value and converted to local time.

@@ -193,7 +193,7 @@ namespace App.IO
 						{
 							result.Add(Path.Combine(relativePath, fileName));
 							long sizeLow = findData.lr;
-							long sizeHigh = findData.lq;
+							long sizeHigh = findData.nFileSizeHigh;
 							// The size comes in two 32-bit halves. A low half that reads as
 							// negative is corrected before it is combined with the high half.
 							if (sizeLow < 0L)

@@ -39,7 +39,7 @@ namespace g
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftCreationTime;
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftLastAccessTime;
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftLastWriteTime;
-            internal int lq;
+            internal int nFileSizeHigh;
             internal int lr;
             internal int reserved0;
             internal int reserved1;
