@@ -247,7 +247,7 @@ namespace App.IO
                         }
                     }
                     {
-                        long LargeFileVal = Wfad.lr;
+                        long LargeFileVal = Wfad.nFileSizeLow;
                         long SmallFileVal = Wfad.nFileSizeHigh;
 
                         if (LargeFileVal < 0)
@@ -289,7 +289,7 @@ namespace App.IO
                             }
                         }
 
-                        long LargeFileVal = Wfad.lr;
+                        long LargeFileVal = Wfad.nFileSizeLow;
                         long SmallFileVal = Wfad.nFileSizeHigh;
 
                         if (LargeFileVal < 0)
@@ -338,7 +338,7 @@ namespace App.IO
                     }
                 }
 
-                long LargeFileVal = Wfad.lr;
+                long LargeFileVal = Wfad.nFileSizeLow;
                 long SmallFileVal = Wfad.nFileSizeHigh;
 
                 // Each FILETIME is joined from its high and low 32-bit halves into one 64-bit

@@ -192,7 +192,7 @@ namespace App.IO
 						else if (includeFiles)
 						{
 							result.Add(Path.Combine(relativePath, fileName));
-							long sizeLow = findData.lr;
+							long sizeLow = findData.nFileSizeLow;
 							long sizeHigh = findData.nFileSizeHigh;
 							// The size comes in two 32-bit halves. A low half that reads as
 							// negative is corrected before it is combined with the high half.

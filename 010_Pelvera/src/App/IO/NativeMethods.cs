@@ -40,7 +40,7 @@ namespace g
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftLastAccessTime;
             internal System.Runtime.InteropServices.ComTypes.FILETIME ftLastWriteTime;
             internal int nFileSizeHigh;
-            internal int lr;
+            internal int nFileSizeLow;
             internal int reserved0;
             internal int reserved1;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
