@@ -346,7 +346,7 @@ namespace App.IO
                 FileDate.CreationTime = DateTime.FromFileTime(((long)Wfad.ftCreationTime.dwHighDateTime << 32) + Wfad.ftCreationTime.dwLowDateTime);
                 FileDate.LastAccessTime = DateTime.FromFileTime(((long)Wfad.ftLastAccessTime.dwHighDateTime << 32) + Wfad.ftLastAccessTime.dwLowDateTime);
                 FileDate.ModifyTime = DateTime.FromFileTime(((long)Wfad.ftLastWriteTime.dwHighDateTime << 32) + Wfad.ftLastWriteTime.dwLowDateTime);
-                FileDate.FileAttributes = Wfad.lt;
+                FileDate.FileAttributes = Wfad.cFileName;
                 FileDate.FileSharingStatus = Wfad.lu;
 
                 long Len = 0;

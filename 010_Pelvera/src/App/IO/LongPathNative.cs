@@ -175,7 +175,7 @@ namespace App.IO
 				string fileName;
 				do
 				{
-					fileName = findData.lt;
+					fileName = findData.cFileName;
 					// Entries carrying the System attribute are skipped unless includeSystem is
 					// true.
 					if (includeSystem || (findData.dwFileAttributes & FileAttributes.System) != FileAttributes.System)

@@ -44,7 +44,7 @@ namespace g
             internal int reserved0;
             internal int reserved1;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
-            internal string lt;
+            internal string cFileName;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 14)]
             internal string lu;
         }
