@@ -347,7 +347,7 @@ namespace App.IO
                 FileDate.LastAccessTime = DateTime.FromFileTime(((long)Wfad.ftLastAccessTime.dwHighDateTime << 32) + Wfad.ftLastAccessTime.dwLowDateTime);
                 FileDate.ModifyTime = DateTime.FromFileTime(((long)Wfad.ftLastWriteTime.dwHighDateTime << 32) + Wfad.ftLastWriteTime.dwLowDateTime);
                 FileDate.FileAttributes = Wfad.cFileName;
-                FileDate.FileSharingStatus = Wfad.lu;
+                FileDate.FileSharingStatus = Wfad.cAlternateFileName;
 
                 long Len = 0;
                 if (LargeFileVal < 0)

@@ -46,7 +46,7 @@ namespace g
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
             internal string cFileName;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 14)]
-            internal string lu;
+            internal string cAlternateFileName;
         }
 
         /// <summary>A find handle, closed with FindClose.</summary>
