@@ -863,7 +863,7 @@ namespace BdcFields {
                 resolver = new BDCFieldsResolver();
                 resolver.Url = Context.Site.czh + ResourceStrings.bna();
                 resolver.Credentials = Context.Site.Kvmqi;
-                Context.Site.Authenticator.ant(resolver);
+                Context.Site.Authenticator.ApplyAuthToSoapClient(resolver);
                 result = resolver.Resolve(BdcName, BdcEntity, Attrid, Value);
                 if (result.Status == ResolveStatus.UniqueMatch || result.Status == ResolveStatus.MultipleMatch) {
                     resolvedId = result.Identifier.Value;

@@ -1547,7 +1547,7 @@ namespace BdcFields
             listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
             listService.Url = site.czh + ResourceStrings.arm();
             listService.Credentials = site.Kvmqi;
-            site.Authenticator.ant(listService);
+            site.Authenticator.ApplyAuthToSoapClient(listService);
 
             XmlDocument requestDocument = new XmlDocument();
             XmlDocument responseDocument = new XmlDocument();
@@ -1748,7 +1748,7 @@ namespace BdcFields
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     listService.Url = site.czh + ResourceStrings.ғ();
                     listService.Credentials = site.Kvmqi;
-                    site.Authenticator.ant(listService);
+                    site.Authenticator.ApplyAuthToSoapClient(listService);
 
                     result = listService.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
                     responseDocument.LoadXml(ResourceStrings.җ() + result.OuterXml);
@@ -1812,7 +1812,7 @@ namespace BdcFields
                     userGroupService = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
                     userGroupService.Url = site.czh + ResourceStrings.ё();
                     userGroupService.Credentials = site.Kvmqi;
-                    site.Authenticator.ant(userGroupService);
+                    site.Authenticator.ApplyAuthToSoapClient(userGroupService);
                     error = "";
                     // This is the last resort; the error text from earlier attempts is cleared
                     // before it. If the group does not exist, the service faults and the catch

@@ -254,7 +254,7 @@ namespace BdcFields
                 lists = new Lists();
                 lists.Url = context.czh + ResourceStrings.ғ();
                 lists.Credentials = context.Kvmqi;
-                context.Authenticator.ant(lists);
+                context.Authenticator.ApplyAuthToSoapClient(lists);
 
                 result = lists.UpdateListItems(library.deo, batch);
                 if (result != null)
@@ -1389,7 +1389,7 @@ namespace BdcFields
             Lists lists = new Lists();
             lists.Url = context.czh + ResourceStrings.arm();
             lists.Credentials = context.Kvmqi;
-            context.Authenticator.ant(lists);
+            context.Authenticator.ApplyAuthToSoapClient(lists);
 
             XmlDocument document = new XmlDocument();
             XmlDocument resultDocument = new XmlDocument();
@@ -1599,7 +1599,7 @@ namespace BdcFields
 
                     lists.Url = context.czh + ResourceStrings.ғ();
                     lists.Credentials = context.Kvmqi;
-                    context.Authenticator.ant(lists);
+                    context.Authenticator.ApplyAuthToSoapClient(lists);
                     result = lists.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
 
                     resultDocument.LoadXml(ResourceStrings.җ() + result.OuterXml);
@@ -1668,7 +1668,7 @@ namespace BdcFields
                     userGroup = new UserGroup();
                     userGroup.Url = context.czh + ResourceStrings.ё();
                     userGroup.Credentials = context.Kvmqi;
-                    context.Authenticator.ant(userGroup);
+                    context.Authenticator.ApplyAuthToSoapClient(userGroup);
                     // The group lookup starts with an empty error, so messages from the two
                     // earlier attempts are dropped once it is reached.
                     error = "";

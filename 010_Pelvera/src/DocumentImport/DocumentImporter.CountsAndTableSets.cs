@@ -259,7 +259,7 @@ namespace DocumentImport
 					listsService = new Lists();
 					listsService.Url = ColumnRegistry.GxUdFZ.Site.czh + Resources.ResourceStrings.ғ();
 					listsService.Credentials = bo;
-					ColumnRegistry.GxUdFZ.Site.Authenticator.ant(listsService);
+					ColumnRegistry.GxUdFZ.Site.Authenticator.ApplyAuthToSoapClient(listsService);
 					document = new XmlDocument();
 					updatesNode = document.CreateNode(XmlNodeType.Element, Resources.ResourceStrings.avv(), "");                     
 					StringBuilder builder = new StringBuilder();

@@ -134,12 +134,6 @@ namespace BdcFields
     /// </summary>
     internal static class RemoteAuthenticatorNames
     {
-        /// <summary>Signs a web service proxy of the site in as the connection is (ApplyAuthToSoapClient).</summary>
-        internal static void ant(this RemoteAuthenticator authenticator, System.Web.Services.Protocols.SoapHttpClientProtocol service)
-        {
-            authenticator.ApplyAuthToSoapClient(service);
-        }
-
         internal static bool amz(this RemoteAuthenticator authenticator, string url)
         {
             return authenticator.SendEncodedRequest(url);
