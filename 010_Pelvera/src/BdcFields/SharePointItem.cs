@@ -213,7 +213,7 @@ namespace BdcFields
         /// <returns>true if it exists</returns>
         public bool ExistsOnServer()
         {
-            return context.Authenticator.amz(serverUrl);
+            return context.Authenticator.SendEncodedRequest(serverUrl);
         }
 
         /// <summary>

@@ -134,11 +134,6 @@ namespace BdcFields
     /// </summary>
     internal static class RemoteAuthenticatorNames
     {
-        internal static bool amz(this RemoteAuthenticator authenticator, string url)
-        {
-            return authenticator.SendEncodedRequest(url);
-        }
-
         internal static bool ana(this RemoteAuthenticator authenticator, SharePointItem item, out List<SharePointItem> folders)
         {
             return authenticator.ParseChildItems(item, out folders);
