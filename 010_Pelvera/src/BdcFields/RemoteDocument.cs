@@ -210,7 +210,7 @@ namespace BdcFields
 
         public bool Delete()
         {
-            return site.Authenticator.anb(path);
+            return site.Authenticator.SendDeleteRequest(path);
         }
 
         /// <summary>

@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool anb(this RemoteAuthenticator authenticator, string url)
-        {
-            return authenticator.SendDeleteRequest(url);
-        }
-
         internal static bool anc(this RemoteAuthenticator authenticator, string firstValue, string secondValue)
         {
             return authenticator.SendTwoParamRequest(firstValue, secondValue);
