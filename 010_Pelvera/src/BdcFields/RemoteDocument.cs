@@ -198,7 +198,7 @@ namespace BdcFields
         public bool CheckIn(string comment, bool directCheckIn)
         {
             if (directCheckIn == true)
-                return site.Authenticator.anc(path, comment);
+                return site.Authenticator.SendTwoParamRequest(path, comment);
             else
                 return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MinorCheckin);
         }

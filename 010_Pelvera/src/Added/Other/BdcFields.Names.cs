@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool anc(this RemoteAuthenticator authenticator, string firstValue, string secondValue)
-        {
-            return authenticator.SendTwoParamRequest(firstValue, secondValue);
-        }
-
         internal static bool ane(this RemoteAuthenticator authenticator, string value)
         {
             return authenticator.SendOneParamRequest(value);
