@@ -234,7 +234,7 @@ namespace BdcFields
 
         public bool UndoCheckOut()
         {
-            return site.Authenticator.ane(path);
+            return site.Authenticator.SendOneParamRequest(path);
         }
 
         internal void SetMetadata(string key, string value)

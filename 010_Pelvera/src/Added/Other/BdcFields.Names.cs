@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool ane(this RemoteAuthenticator authenticator, string value)
-        {
-            return authenticator.SendOneParamRequest(value);
-        }
-
         internal static bool anf(this RemoteAuthenticator authenticator, string firstValue, string secondValue)
         {
             return authenticator.SendCredentialsRequest(firstValue, secondValue);
