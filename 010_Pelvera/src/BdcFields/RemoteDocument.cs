@@ -220,7 +220,7 @@ namespace BdcFields
         public bool Rename(string newName)
         {
             string newPath = path.Substring(0, path.LastIndexOf(ResourceStrings.Ρ()) + 1) + newName;
-            if (site.Authenticator.anf(path, newPath) == true)
+            if (site.Authenticator.SendCredentialsRequest(path, newPath) == true)
                 path = newPath;
             else
                 return false;

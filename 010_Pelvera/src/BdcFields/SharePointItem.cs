@@ -1463,7 +1463,7 @@ namespace BdcFields
             // serverUrl changes only when the server call succeeds, and FileName keeps the old
             // name.
             string newPath = serverUrl.Substring(0, serverUrl.LastIndexOf(ResourceStrings.Ρ()) + 1) + newName;
-            if (context.Authenticator.anf(serverUrl, newPath))
+            if (context.Authenticator.SendCredentialsRequest(serverUrl, newPath))
             {
                 serverUrl = newPath;
             }

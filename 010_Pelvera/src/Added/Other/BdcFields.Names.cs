@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool anf(this RemoteAuthenticator authenticator, string firstValue, string secondValue)
-        {
-            return authenticator.SendCredentialsRequest(firstValue, secondValue);
-        }
-
         internal static bool ang(this RemoteAuthenticator authenticator, string fileName, NameValueCollection metadata, System.IO.Stream content, bool overwrite, out string result, string location, bool isGetRequest)
         {
             return authenticator.PostFormWithResult(fileName, metadata, content, overwrite, out result, location, isGetRequest);
