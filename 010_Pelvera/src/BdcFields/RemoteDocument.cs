@@ -174,7 +174,7 @@ namespace BdcFields
 
         public bool UploadFile(System.IO.Stream content, bool overwrite, out string errorMessage, string comment, bool keepVersions)
         {
-            return site.Authenticator.ang(path, metadata, content, overwrite, out errorMessage, comment, keepVersions);
+            return site.Authenticator.PostFormWithResult(path, metadata, content, overwrite, out errorMessage, comment, keepVersions);
         }
 
         /// <summary>

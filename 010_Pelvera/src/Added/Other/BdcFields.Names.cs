@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool ang(this RemoteAuthenticator authenticator, string fileName, NameValueCollection metadata, System.IO.Stream content, bool overwrite, out string result, string location, bool isGetRequest)
-        {
-            return authenticator.PostFormWithResult(fileName, metadata, content, overwrite, out result, location, isGetRequest);
-        }
-
         internal static bool anh(this RemoteAuthenticator authenticator, string fileName, ref NameValueCollection metadata, System.IO.Stream content, bool overwrite, out string result, string location, bool isGetRequest)
         {
             return authenticator.PostFormWithRefParams(fileName, ref metadata, content, overwrite, out result, location, isGetRequest);
