@@ -183,7 +183,7 @@ namespace BdcFields
         /// </summary>
         public bool UploadFileUpdatingMetadata(System.IO.Stream content, bool overwrite, out string errorMessage, string comment, bool keepVersions)
         {
-            return site.Authenticator.anh(path, ref metadata, content, overwrite, out errorMessage, comment, keepVersions);
+            return site.Authenticator.PostFormWithRefParams(path, ref metadata, content, overwrite, out errorMessage, comment, keepVersions);
         }
 
         public bool GetVersionInfo(out string version, out string errorMessage)

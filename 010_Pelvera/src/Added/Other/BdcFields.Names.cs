@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool anh(this RemoteAuthenticator authenticator, string fileName, ref NameValueCollection metadata, System.IO.Stream content, bool overwrite, out string result, string location, bool isGetRequest)
-        {
-            return authenticator.PostFormWithRefParams(fileName, ref metadata, content, overwrite, out result, location, isGetRequest);
-        }
-
         internal static bool PfXV6Z(this RemoteAuthenticator authenticator, string url, NameValueCollection metadata, out string firstValue, out string secondValue)
         {
             return authenticator.SendAndReadPair(url, metadata, out firstValue, out secondValue);
