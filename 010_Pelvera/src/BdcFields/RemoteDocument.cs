@@ -188,7 +188,7 @@ namespace BdcFields
 
         public bool GetVersionInfo(out string version, out string errorMessage)
         {
-            return site.Authenticator.PfXV6Z(path, metadata, out version, out errorMessage);
+            return site.Authenticator.SendAndReadPair(path, metadata, out version, out errorMessage);
         }
 
         /// <summary>

@@ -1373,7 +1373,7 @@ namespace BdcFields
         {
             string resultCode = "";
             string resultMessage = "";
-            return context.Authenticator.PfXV6Z(serverUrl, properties, out resultCode, out resultMessage);
+            return context.Authenticator.SendAndReadPair(serverUrl, properties, out resultCode, out resultMessage);
         }
 
         /// <summary>

@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool PfXV6Z(this RemoteAuthenticator authenticator, string url, NameValueCollection metadata, out string firstValue, out string secondValue)
-        {
-            return authenticator.SendAndReadPair(url, metadata, out firstValue, out secondValue);
-        }
-
         internal static bool JDuol(this RemoteAuthenticator authenticator, string url)
         {
             return authenticator.SendUrlCommand(url);
