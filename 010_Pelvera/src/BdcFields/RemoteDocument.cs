@@ -1517,7 +1517,7 @@ namespace BdcFields
         /// </summary>
         public bool Remove()
         {
-            if (site.Authenticator.JDuol(path) == true)
+            if (site.Authenticator.SendUrlCommand(path) == true)
             {
                 status = Pelvera.Dockit.Importing.Remoting.Status.NotFound;
                 return true;

@@ -144,11 +144,6 @@ namespace BdcFields
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
 
-        internal static bool JDuol(this RemoteAuthenticator authenticator, string url)
-        {
-            return authenticator.SendUrlCommand(url);
-        }
-
         internal static bool pJdFkZ(this RemoteAuthenticator authenticator, string url, out NameValueCollection properties)
         {
             return authenticator.RequestParameters(url, out properties);
