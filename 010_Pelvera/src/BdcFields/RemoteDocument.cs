@@ -1650,7 +1650,7 @@ namespace BdcFields
             status = Pelvera.Dockit.Importing.Remoting.Status.NotVerified;
             try
             {
-                site.Authenticator.pJdFkZ(path, out properties);
+                site.Authenticator.RequestParameters(path, out properties);
             }
             catch (Exception ex)
             {

@@ -1514,7 +1514,7 @@ namespace BdcFields
             status = Status.NotVerified;
             try
             {
-                if (!context.Authenticator.pJdFkZ(serverUrl, out result))
+                if (!context.Authenticator.RequestParameters(serverUrl, out result))
                 {
                     status = Status.NotFound;
                     return;

@@ -143,11 +143,6 @@ namespace BdcFields
         {
             return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
         }
-
-        internal static bool pJdFkZ(this RemoteAuthenticator authenticator, string url, out NameValueCollection properties)
-        {
-            return authenticator.RequestParameters(url, out properties);
-        }
     }
 }
 
