@@ -1535,13 +1535,13 @@ namespace BdcFields
         private void LoadFolders()
         {
             folderInfo = new FolderData();
-            context.Authenticator.ana(this, out folderInfo.adp, out folderInfo.files);
+            context.Authenticator.ParseChildItemsWithRefs(this, out folderInfo.adp, out folderInfo.files);
         }
 
         private void LoadChildItems()
         {
             folderInfo = new FolderData();
-            context.Authenticator.ana(this, out folderInfo.adp);
+            context.Authenticator.ParseChildItems(this, out folderInfo.adp);
         }
 
         /// <summary>

@@ -122,30 +122,6 @@ namespace BdcFields
     }
 }
 
-namespace BdcFields
-{
-    using System.Collections.Generic;
-    using System.Collections.Specialized;
-
-    /// <summary>
-    /// RemoteAuthenticator's requests under the names SiteContext, SharePointItem, RemoteDocument and BdcField call them
-    /// by. The short names follow the order the requests are declared in (SendEncodedRequest … PostFormWithRefParams; the
-    /// two listings share one name); the others are joined by their signatures.
-    /// </summary>
-    internal static class RemoteAuthenticatorNames
-    {
-        internal static bool ana(this RemoteAuthenticator authenticator, SharePointItem item, out List<SharePointItem> folders)
-        {
-            return authenticator.ParseChildItems(item, out folders);
-        }
-
-        internal static bool ana(this RemoteAuthenticator authenticator, SharePointItem item, out List<SharePointItem> folders, out List<RemoteDocument> files)
-        {
-            return authenticator.ParseChildItemsWithRefs(item, out folders, out files);
-        }
-    }
-}
-
 namespace ListValueSplitter
 {
     public static partial class FieldNameEncoder
