@@ -200,12 +200,12 @@ namespace BdcFields
             if (directCheckIn == true)
                 return site.Authenticator.SendTwoParamRequest(path, comment);
             else
-                return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MinorCheckin);
+                return site.CheckIn(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MinorCheckin);
         }
 
         public bool CheckInOverwrite(string comment)
         {
-            return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.OverwriteCheckin);
+            return site.CheckIn(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.OverwriteCheckin);
         }
 
         public bool Delete()
@@ -229,7 +229,7 @@ namespace BdcFields
 
         public bool CheckInMajor(string comment)
         {
-            return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MajorCheckin);
+            return site.CheckIn(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MajorCheckin);
         }
 
         public bool UndoCheckOut()

@@ -30,11 +30,6 @@ namespace BdcFields
             authSession = authenticator.CreateSession(webUrl);
         }
 
-        internal bool tb(string fileUrl, string comment, Pelvera.Dockit.Importing.Remoting.CheckInType checkInType)
-        {
-            return CheckIn(fileUrl, comment, checkInType);
-        }
-
         internal string sw(string name, out string userId)
         {
             return ResolveUser(name, out userId);
