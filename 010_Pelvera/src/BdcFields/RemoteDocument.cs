@@ -1804,7 +1804,7 @@ namespace BdcFields
             principalId = ResourceStrings.Щ();
             try
             {
-                error = site.sw(value, out principalId);
+                error = site.ResolveUser(value, out principalId);
                 if (principalId == ResourceStrings.Щ())
                     error = site.QneZzZ(value, out principalId);
                 if (principalId == ResourceStrings.Щ())

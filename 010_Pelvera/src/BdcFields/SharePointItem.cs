@@ -1657,7 +1657,7 @@ namespace BdcFields
 
             try
             {
-                error = context.sw(value, out userId);
+                error = context.ResolveUser(value, out userId);
                 if (userId == ResourceStrings.Щ())
                 {
                     error = context.QneZzZ(value, out userId);

@@ -30,11 +30,6 @@ namespace BdcFields
             authSession = authenticator.CreateSession(webUrl);
         }
 
-        internal string sw(string name, out string userId)
-        {
-            return ResolveUser(name, out userId);
-        }
-
         internal string QneZzZ(string name, out string groupId)
         {
             return ResolveGroup(name, out groupId);
