@@ -1806,7 +1806,7 @@ namespace BdcFields
             {
                 error = site.ResolveUser(value, out principalId);
                 if (principalId == ResourceStrings.Щ())
-                    error = site.QneZzZ(value, out principalId);
+                    error = site.ResolveGroup(value, out principalId);
                 if (principalId == ResourceStrings.Щ())
                 {
                     userGroupService = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();

@@ -1646,7 +1646,7 @@ namespace BdcFields
 
         /// <summary>
         /// Tries up to three sources in order, moving on only while userId is still the Щ marker:
-        /// context.sw, then context.QneZzZ, then the group service.
+        /// context.ResolveUser, then context.ResolveGroup, then the group service.
         /// </summary>
         private string ResolveUserId(BdcField field, string value, out string userId)
         {
@@ -1660,7 +1660,7 @@ namespace BdcFields
                 error = context.ResolveUser(value, out userId);
                 if (userId == ResourceStrings.Щ())
                 {
-                    error = context.QneZzZ(value, out userId);
+                    error = context.ResolveGroup(value, out userId);
                 }
 
                 if (userId == ResourceStrings.Щ())

@@ -30,11 +30,6 @@ namespace BdcFields
             authSession = authenticator.CreateSession(webUrl);
         }
 
-        internal string QneZzZ(string name, out string groupId)
-        {
-            return ResolveGroup(name, out groupId);
-        }
-
         internal string sy(string audienceNames, out string resolvedAudiences)
         {
             return ResolveAudiences(audienceNames, out resolvedAudiences);
