@@ -648,7 +648,7 @@ namespace BdcFields
             {
                 valueType = 'S';
                 // The site call fills displayValue, and the stored value is set to that result.
-                error = site.sy(value, out displayValue);
+                error = site.ResolveAudiences(value, out displayValue);
                 value = displayValue;
                 if (String.IsNullOrEmpty(error) == false)
                     error = error + ResourceStrings.bpt();

@@ -808,7 +808,7 @@ namespace BdcFields
                 valueType = 'S';
                 // context.sy both converts the value and produces displayValue, which then becomes
                 // the stored value.
-                error = context.sy(value, out displayValue);
+                error = context.ResolveAudiences(value, out displayValue);
                 value = displayValue;
                 if (!string.IsNullOrEmpty(error))
                 {

@@ -30,11 +30,6 @@ namespace BdcFields
             authSession = authenticator.CreateSession(webUrl);
         }
 
-        internal string sy(string audienceNames, out string resolvedAudiences)
-        {
-            return ResolveAudiences(audienceNames, out resolvedAudiences);
-        }
-
         /// <summary>The version of the server's import service (SiteInfo).</summary>
         internal SourceDefinition czk
         {
