@@ -799,7 +799,7 @@ namespace BdcFields {
                                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bne(), ResourceStrings.bnf(), value);
                             } else {
                                 // Make a Call to Query the List
-                                MMSQuery = Context.SiteColumnMapper.qLDL2Z(Context.Site.czh, Context.deo, Name, InstanceId, valueName, out RetValue);
+                                MMSQuery = Context.SiteColumnMapper.qLDL2Z(Context.Site.SiteUrl, Context.deo, Name, InstanceId, valueName, out RetValue);
 
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around
@@ -861,7 +861,7 @@ namespace BdcFields {
             string resolvedId = string.Empty;
             try {
                 resolver = new BDCFieldsResolver();
-                resolver.Url = Context.Site.czh + ResourceStrings.bna();
+                resolver.Url = Context.Site.SiteUrl + ResourceStrings.bna();
                 resolver.Credentials = Context.Site.Kvmqi;
                 Context.Site.Authenticator.ApplyAuthToSoapClient(resolver);
                 result = resolver.Resolve(BdcName, BdcEntity, Attrid, Value);

@@ -58,7 +58,7 @@ namespace BdcFields
                 {
                     return null;
                 }
-                string webPath = new Uri(site.czh).AbsolutePath.TrimEnd('/');
+                string webPath = new Uri(site.SiteUrl).AbsolutePath.TrimEnd('/');
                 if (rootFolder.StartsWith(webPath + "/", StringComparison.OrdinalIgnoreCase))
                 {
                     rootFolder = rootFolder.Substring(webPath.Length);
@@ -113,7 +113,7 @@ namespace BdcFields
                 try
                 {
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
-                    listService.Url = string.Concat(site.czh, Resources.ResourceStrings.arm());
+                    listService.Url = string.Concat(site.SiteUrl, Resources.ResourceStrings.arm());
                     listService.Credentials = site.Kvmqi;
                     site.Authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
                     listElement = (XmlElement)listService.GetList(url);

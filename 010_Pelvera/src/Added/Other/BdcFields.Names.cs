@@ -6,12 +6,6 @@ namespace BdcFields
 {
     public partial class SiteContext
     {
-        /// <summary>The site's url (SiteUrl).</summary>
-        internal string czh
-        {
-            get { return webUrl; }
-        }
-
         /// <summary>The credentials the site's services are called with (Credentials).</summary>
         internal ICredentials Kvmqi
         {
