@@ -862,7 +862,7 @@ namespace BdcFields {
             try {
                 resolver = new BDCFieldsResolver();
                 resolver.Url = Context.Site.SiteUrl + ResourceStrings.bna();
-                resolver.Credentials = Context.Site.Kvmqi;
+                resolver.Credentials = Context.Site.Credentials;
                 Context.Site.Authenticator.ApplyAuthToSoapClient(resolver);
                 result = resolver.Resolve(BdcName, BdcEntity, Attrid, Value);
                 if (result.Status == ResolveStatus.UniqueMatch || result.Status == ResolveStatus.MultipleMatch) {

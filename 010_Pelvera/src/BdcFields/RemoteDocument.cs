@@ -1546,7 +1546,7 @@ namespace BdcFields
 
             listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
             listService.Url = site.czh + ResourceStrings.arm();
-            listService.Credentials = site.Kvmqi;
+            listService.Credentials = site.Credentials;
             site.Authenticator.ApplyAuthToSoapClient(listService);
 
             XmlDocument requestDocument = new XmlDocument();
@@ -1747,7 +1747,7 @@ namespace BdcFields
 
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     listService.Url = site.czh + ResourceStrings.ғ();
-                    listService.Credentials = site.Kvmqi;
+                    listService.Credentials = site.Credentials;
                     site.Authenticator.ApplyAuthToSoapClient(listService);
 
                     result = listService.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
@@ -1811,7 +1811,7 @@ namespace BdcFields
                 {
                     userGroupService = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
                     userGroupService.Url = site.czh + ResourceStrings.ё();
-                    userGroupService.Credentials = site.Kvmqi;
+                    userGroupService.Credentials = site.Credentials;
                     site.Authenticator.ApplyAuthToSoapClient(userGroupService);
                     error = "";
                     // This is the last resort; the error text from earlier attempts is cleared

@@ -253,7 +253,7 @@ namespace BdcFields
 
                 lists = new Lists();
                 lists.Url = context.czh + ResourceStrings.ғ();
-                lists.Credentials = context.Kvmqi;
+                lists.Credentials = context.Credentials;
                 context.Authenticator.ApplyAuthToSoapClient(lists);
 
                 result = lists.UpdateListItems(library.deo, batch);
@@ -1388,7 +1388,7 @@ namespace BdcFields
 
             Lists lists = new Lists();
             lists.Url = context.czh + ResourceStrings.arm();
-            lists.Credentials = context.Kvmqi;
+            lists.Credentials = context.Credentials;
             context.Authenticator.ApplyAuthToSoapClient(lists);
 
             XmlDocument document = new XmlDocument();
@@ -1598,7 +1598,7 @@ namespace BdcFields
                     lists = new Lists();
 
                     lists.Url = context.czh + ResourceStrings.ғ();
-                    lists.Credentials = context.Kvmqi;
+                    lists.Credentials = context.Credentials;
                     context.Authenticator.ApplyAuthToSoapClient(lists);
                     result = lists.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
 
@@ -1667,7 +1667,7 @@ namespace BdcFields
                 {
                     userGroup = new UserGroup();
                     userGroup.Url = context.czh + ResourceStrings.ё();
-                    userGroup.Credentials = context.Kvmqi;
+                    userGroup.Credentials = context.Credentials;
                     context.Authenticator.ApplyAuthToSoapClient(userGroup);
                     // The group lookup starts with an empty error, so messages from the two
                     // earlier attempts are dropped once it is reached.

@@ -114,7 +114,7 @@ namespace BdcFields
                 {
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     listService.Url = string.Concat(site.SiteUrl, Resources.ResourceStrings.arm());
-                    listService.Credentials = site.Kvmqi;
+                    listService.Credentials = site.Credentials;
                     site.Authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
                     listElement = (XmlElement)listService.GetList(url);
                 }

@@ -6,12 +6,6 @@ namespace BdcFields
 {
     public partial class SiteContext
     {
-        /// <summary>The credentials the site's services are called with (Credentials).</summary>
-        internal ICredentials Kvmqi
-        {
-            get { return credentials; }
-        }
-
         /// <summary>The signed-in connection that prepares the site's service proxies (Context).</summary>
         internal RemoteAuthenticator Authenticator
         {
