@@ -111,7 +111,7 @@ namespace BdcFields {
                     SourceDefinition sourceDefinition = null;
                     try {
                         if (context != null && context.Site != null) {
-                            sourceDefinition = context.Site.czk;
+                            sourceDefinition = context.Site.SiteInfo;
                         }
 
                         if (element.HasAttribute(ResourceStrings.bos())) {

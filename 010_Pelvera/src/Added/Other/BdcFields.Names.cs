@@ -17,12 +17,6 @@ namespace BdcFields
         {
             authSession = authenticator.CreateSession(webUrl);
         }
-
-        /// <summary>The version of the server's import service (SiteInfo).</summary>
-        internal SourceDefinition czk
-        {
-            get { return sourceDefinition; }
-        }
     }
 
     public partial class SourceDefinition
