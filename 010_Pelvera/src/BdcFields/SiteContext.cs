@@ -103,9 +103,9 @@ namespace BdcFields
             // Initialize groups table
             InitGroupTable();
 
-            // Only contexts built from a url call st() here. Contexts built from an XmlElement
+            // Only contexts built from a url call OpenSession() here. Contexts built from an XmlElement
             // call it on the first read of Settings.
-            st();
+            OpenSession();
         }
 
         /// <summary>
@@ -235,7 +235,7 @@ namespace BdcFields
             get
             {
                 if (authSession == null)
-                    st();
+                    OpenSession();
 
                 return authSession;
             }

@@ -13,7 +13,7 @@ namespace BdcFields
         }
 
         /// <summary>Opens the sign-in session on the site's url (Settings; Initialize opens it at once).</summary>
-        private void st()
+        private void OpenSession()
         {
             authSession = authenticator.CreateSession(webUrl);
         }
