@@ -84,7 +84,7 @@ namespace BdcFields {
                         // A placeholder field name is replaced with the library-level name from
                         // the context.
                         if (String.Equals(fieldName, ResourceStrings.boo(), StringComparison.InvariantCultureIgnoreCase)) {
-                            fieldName = context.deo;
+                            fieldName = context.ListId;
                         }
                         if (attributeElement.HasAttribute(ResourceStrings.bop())) {
                             fieldTypeName = attributeElement.Attributes[ResourceStrings.bop()].Value;
@@ -799,7 +799,7 @@ namespace BdcFields {
                                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bne(), ResourceStrings.bnf(), value);
                             } else {
                                 // Make a Call to Query the List
-                                MMSQuery = Context.SiteColumnMapper.qLDL2Z(Context.Site.SiteUrl, Context.deo, Name, InstanceId, valueName, out RetValue);
+                                MMSQuery = Context.SiteColumnMapper.qLDL2Z(Context.Site.SiteUrl, Context.ListId, Name, InstanceId, valueName, out RetValue);
 
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around

@@ -1233,7 +1233,7 @@ namespace BdcFields
 
                     // The lookup key is the last path segment only. Parent matching is done
                     // client-side on the candidates returned, up to limit.
-                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.deo), field.Name, termName, limit);
+                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.ListId), field.Name, termName, limit);
 
                     if (candidates != null && candidates.Length > 0)
                     {
@@ -1377,7 +1377,7 @@ namespace BdcFields
                         // parentId must parse as a GUID. If KeyField is not a GUID at the top
                         // level, the constructor throws, and the error is rethrown as
                         // ApplicationException.
-                        result = field.Context.SiteColumnMapper.rjzlR(new Guid(field.Context.deo), field.Name, new Guid(parentId), remainingPath, out errorMessage);
+                        result = field.Context.SiteColumnMapper.rjzlR(new Guid(field.Context.ListId), field.Name, new Guid(parentId), remainingPath, out errorMessage);
                     }
                 }
                 catch (Exception ex)

@@ -256,7 +256,7 @@ namespace BdcFields
                 lists.Credentials = context.Credentials;
                 context.Authenticator.ApplyAuthToSoapClient(lists);
 
-                result = lists.UpdateListItems(library.deo, batch);
+                result = lists.UpdateListItems(library.ListId, batch);
                 if (result != null)
                 {
                     XmlNode resultNode = null, codeNode = null, messageNode = null, lastNode = null;
@@ -1723,7 +1723,7 @@ namespace BdcFields
                     }
                     // The id of the list in field.Context must parse as a Guid; otherwise the
                     // catch returns null.
-                    TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.deo), field.Name, label, termOption);
+                    TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.ListId), field.Name, label, termOption);
                     if (candidates != null && candidates.Length > 0)
                     {
                         if (hasPath)

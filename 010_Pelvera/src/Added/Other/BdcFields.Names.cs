@@ -39,7 +39,7 @@ namespace BdcFields
 
         /// <summary>The library as the site's list collection names it (its id: the Lists service takes it as the list
         /// name, the metadata service as the list's Guid).</summary>
-        internal string deo
+        internal string ListId
         {
             get { return url; }
         }
