@@ -54,9 +54,9 @@ namespace BdcFields {
                     // The library-wide append setting overrides the per-column attribute. The
                     // attribute is read only when neither forced mode applies. An unparsable value
                     // means no appending.
-                    if (context.dew == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
+                    if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
                         appendsNewValues = false;
-                    } else if (context.dew == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
+                    } else if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
                         appendsNewValues = true;
                     } else if (element.HasAttribute(ResourceStrings.boi())) {
                         if (!bool.TryParse(element.Attributes[ResourceStrings.boi()].Value, out appendsNewValues)) {
@@ -179,9 +179,9 @@ namespace BdcFields {
                     }
                     // As with fill-in values, the library-wide append mode overrides the per-field
                     // setting.
-                    if (context.dew == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
+                    if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.JustAddNewValues) {
                         allowsAppend = false;
-                    } else if (context.dew == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
+                    } else if (context.FillInAppendType == LibraryInfo.FillInFieldAppendType.AlwaysAddNewValues) {
                         allowsAppend = true;
                     }
 

@@ -30,7 +30,7 @@ namespace BdcFields
         private FillInFieldAppendType appendType = FillInFieldAppendType.UseSharePointDefault;
 
         /// <summary>How the library's fill-in columns take new values; by default each column's own setting.</summary>
-        internal FillInFieldAppendType dew
+        internal FillInFieldAppendType FillInAppendType
         {
             get { return appendType; }
             set { appendType = value; }
