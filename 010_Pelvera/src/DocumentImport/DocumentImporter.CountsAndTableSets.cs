@@ -341,10 +341,10 @@ namespace DocumentImport
 			{
 				// A library that is already in the table is skipped whole, so repeated calls for
 				// the same library add no duplicate rows.
-				DataRow existingRow = libraryTable.Rows.Find(library.deu);
+				DataRow existingRow = libraryTable.Rows.Find(library.ListTitle);
                 if (existingRow == null)
                 {
-                    libraryTable.Rows.Add(library.deu, library.Fs2nrZ, library.qCZj4Z, library.des, library.mocWeZ, ColumnRegistry.dby, ColumnRegistry.dbz);
+                    libraryTable.Rows.Add(library.ListTitle, library.Fs2nrZ, library.qCZj4Z, library.des, library.mocWeZ, ColumnRegistry.dby, ColumnRegistry.dbz);
 
                     foreach (DataColumn column in ColumnRegistry.dbv.Keys)
                     {
@@ -356,14 +356,14 @@ namespace DocumentImport
                             {
                                 // A failure on one column is caught inside the loop so the
                                 // remaining columns are still recorded.
-                                logColumnTable.Rows.Add(library.deu, column.ColumnName, field.Kind, true, field.IsEnabled);
+                                logColumnTable.Rows.Add(library.ListTitle, column.ColumnName, field.Kind, true, field.IsEnabled);
                             }
                             else
                             {
                                 // A column with no mapped field is still recorded, with an empty
                                 // kind and both flags false, and the mismatch is logged.
-                                logColumnTable.Rows.Add(library.deu, column.ColumnName, "", false, false);
-                                LogLibraryActivity(TaskLibraryActivityType.LibraryColumnUnMatch, library.deu, column.ColumnName);
+                                logColumnTable.Rows.Add(library.ListTitle, column.ColumnName, "", false, false);
+                                LogLibraryActivity(TaskLibraryActivityType.LibraryColumnUnMatch, library.ListTitle, column.ColumnName);
                             }
                         }
                         catch (Exception ex)
@@ -377,7 +377,7 @@ namespace DocumentImport
 
                     foreach (FieldOption option in library.cGsf7Z)
                     {
-                        lOsF0Z.Rows.Add(library.deu, option.Name, isFirst);
+                        lOsF0Z.Rows.Add(library.ListTitle, option.Name, isFirst);
                         isFirst = false;
                     }
 

@@ -43,7 +43,7 @@ namespace BdcFields
         }
 
         /// <summary>The library's title.</summary>
-        internal string deu
+        internal string ListTitle
         {
             get { return ListAttribute("Title"); }
         }
