@@ -739,7 +739,7 @@ namespace BdcFields
                                 string relatedFieldName = string.Empty;
 
                                 relatedFieldName = field.FilterMap[encodedName];
-                                foreach (BdcField relatedField in field.Context.dep)
+                                foreach (BdcField relatedField in field.Context.ListColumns)
                                 {
                                     try
                                     {

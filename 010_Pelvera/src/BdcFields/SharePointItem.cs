@@ -901,7 +901,7 @@ namespace BdcFields
                                 // calling this method again. Self is excluded so the call cannot
                                 // recurse on the same field, and only the first field whose name
                                 // matches is set.
-                                foreach (BdcField related in field.Context.dep)
+                                foreach (BdcField related in field.Context.ListColumns)
                                 {
                                     try
                                     {

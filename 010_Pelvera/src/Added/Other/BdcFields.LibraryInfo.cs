@@ -68,7 +68,7 @@ namespace BdcFields
         }
 
         /// <summary>The library's columns.</summary>
-        internal ReadOnlyCollection<BdcField> dep
+        internal ReadOnlyCollection<BdcField> ListColumns
         {
             get
             {
