@@ -799,7 +799,7 @@ namespace BdcFields {
                                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bne(), ResourceStrings.bnf(), value);
                             } else {
                                 // Make a Call to Query the List
-                                MMSQuery = Context.SiteColumnMapper.qLDL2Z(Context.Site.SiteUrl, Context.ListId, Name, InstanceId, valueName, out RetValue);
+                                MMSQuery = Context.SiteColumnMapper.GetPropertyID(Context.Site.SiteUrl, Context.ListId, Name, InstanceId, valueName, out RetValue);
 
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around

@@ -43,7 +43,7 @@ namespace d
 
         /// <summary>The external-data record of the list's column for the entity instance and value; null, with the
         /// reason in message, when there is none.</summary>
-        internal FieldResolution qLDL2Z(string webUrl, string listId, string fieldName, string instanceId, string value, out string message)
+        internal FieldResolution GetPropertyID(string webUrl, string listId, string fieldName, string instanceId, string value, out string message)
         {
             LobSystemDetails details = Updater.GetPropertyID(webUrl, listId, fieldName, instanceId, value, out message);
             return details == null ? null : new FieldResolution(details);
