@@ -841,7 +841,7 @@ namespace BdcFields {
             string RetString = string.Empty;
             try {
                 if (fieldContext.SiteColumnMapper != null && fieldContext.SiteColumnMapper.dbn) {
-                    RetString = fieldContext.SiteColumnMapper.aae(value);
+                    RetString = fieldContext.SiteColumnMapper.GetEncodedPropertyID(value);
                 }
             } catch (Exception ex) {
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.bnb(), ResourceStrings.bgc(), ResourceStrings.bnd(), ex.Message);

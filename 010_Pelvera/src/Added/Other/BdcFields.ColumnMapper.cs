@@ -50,7 +50,7 @@ namespace d
         }
 
         /// <summary>The identifier of an external-data value as the service encodes it.</summary>
-        internal string aae(string value)
+        internal string GetEncodedPropertyID(string value)
         {
             return Updater.GetEncodedPropertyID(value);
         }
