@@ -1233,7 +1233,7 @@ namespace BdcFields
 
                     // The lookup key is the last path segment only. Parent matching is done
                     // client-side on the candidates returned, up to limit.
-                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.ListId), field.Name, termName, limit);
+                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.SiteColumnMapper.GetTermsByLabel(new Guid(field.Context.ListId), field.Name, termName, limit);
 
                     if (candidates != null && candidates.Length > 0)
                     {

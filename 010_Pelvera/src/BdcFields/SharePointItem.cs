@@ -1723,7 +1723,7 @@ namespace BdcFields
                     }
                     // The id of the list in field.Context must parse as a Guid; otherwise the
                     // catch returns null.
-                    TermDetails[] candidates = field.Context.SiteColumnMapper.zz(new Guid(field.Context.ListId), field.Name, label, termOption);
+                    TermDetails[] candidates = field.Context.SiteColumnMapper.GetTermsByLabel(new Guid(field.Context.ListId), field.Name, label, termOption);
                     if (candidates != null && candidates.Length > 0)
                     {
                         if (hasPath)

@@ -56,7 +56,7 @@ namespace d
         }
 
         /// <summary>The terms of the list's column with the label, at most limit of them.</summary>
-        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] zz(Guid listId, string fieldName, string label, int limit)
+        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] GetTermsByLabel(Guid listId, string fieldName, string label, int limit)
         {
             return ToImporterTerms(Updater.GetTermsByLabel(listId, fieldName, label, limit));
         }
