@@ -1377,7 +1377,7 @@ namespace BdcFields
                         // parentId must parse as a GUID. If KeyField is not a GUID at the top
                         // level, the constructor throws, and the error is rethrown as
                         // ApplicationException.
-                        result = field.Context.SiteColumnMapper.rjzlR(new Guid(field.Context.ListId), field.Name, new Guid(parentId), remainingPath, out errorMessage);
+                        result = field.Context.SiteColumnMapper.AddTerms(new Guid(field.Context.ListId), field.Name, new Guid(parentId), remainingPath, out errorMessage);
                     }
                 }
                 catch (Exception ex)

@@ -62,7 +62,7 @@ namespace d
         }
 
         /// <summary>Creates the terms of the path below the parent term.</summary>
-        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails rjzlR(Guid listId, string fieldName, Guid parentId, string path, out string message)
+        internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails AddTerms(Guid listId, string fieldName, Guid parentId, string path, out string message)
         {
             message = string.Empty;
             Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails[] created = { Updater.AddTerms(listId, fieldName, parentId, path) };
