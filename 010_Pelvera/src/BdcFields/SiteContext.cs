@@ -1153,7 +1153,7 @@ namespace BdcFields
 
                         if (candidate.Trim() != string.Empty)
                         {
-                            remoteId = columnMapper.pgQ0jZ(candidate.Trim());
+                            remoteId = columnMapper.GetADsPath(candidate.Trim());
 
                             if (!string.IsNullOrEmpty(remoteId))
                             {

@@ -70,7 +70,7 @@ namespace d
         }
 
         /// <summary>The directory path of an account (LDAP://…).</summary>
-        internal string pgQ0jZ(string accountName)
+        internal string GetADsPath(string accountName)
         {
             return Updater.GetADsPath(accountName);
         }
