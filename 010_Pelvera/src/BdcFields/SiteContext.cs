@@ -974,7 +974,7 @@ namespace BdcFields
 
                 try
                 {
-                    foreach (Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience item in columnMapper.zy())
+                    foreach (Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience item in columnMapper.LoadGlobalAudience())
                     {
                         // Keys are lower-cased with the invariant culture to match the lookup in
                         // ResolveAudiences. Two names that differ only by case make Add throw;

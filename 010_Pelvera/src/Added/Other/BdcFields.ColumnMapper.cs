@@ -76,7 +76,7 @@ namespace d
         }
 
         /// <summary>The site's global audiences.</summary>
-        internal Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience[] zy()
+        internal Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience[] LoadGlobalAudience()
         {
             Pelvera.XPlica.Exporting.XPlicaListManagement12.SPGlobalAudience[] audiences = Updater.LoadGlobalAudience();
             if (audiences == null)
