@@ -133,7 +133,7 @@ namespace d
             }
 
             /// <summary>The record's field name.</summary>
-            internal string aal
+            internal string PropertyFieldName
             {
                 get { return details.PropertyFieldName; }
             }
