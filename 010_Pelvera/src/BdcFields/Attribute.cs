@@ -804,7 +804,7 @@ namespace BdcFields {
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around
                                 // the service's message.
-                                if (MMSQuery != null && MMSQuery.PropertyFieldName != null && MMSQuery.Wum8w != null && MMSQuery.aam != null ) {
+                                if (MMSQuery != null && MMSQuery.PropertyFieldName != null && MMSQuery.PropertyFieldKey != null && MMSQuery.aam != null ) {
 
                                      CTermGUID=MMSQuery.aam;
 

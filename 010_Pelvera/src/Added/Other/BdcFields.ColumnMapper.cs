@@ -139,7 +139,7 @@ namespace d
             }
 
             /// <summary>The record's key.</summary>
-            internal string Wum8w
+            internal string PropertyFieldKey
             {
                 get { return details.PropertyFieldKey; }
             }
