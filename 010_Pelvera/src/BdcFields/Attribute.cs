@@ -804,9 +804,9 @@ namespace BdcFields {
                                 // A result is accepted and cached only when all three parts are
                                 // present; otherwise RetValue carries the error text built around
                                 // the service's message.
-                                if (MMSQuery != null && MMSQuery.PropertyFieldName != null && MMSQuery.PropertyFieldKey != null && MMSQuery.aam != null ) {
+                                if (MMSQuery != null && MMSQuery.PropertyFieldName != null && MMSQuery.PropertyFieldKey != null && MMSQuery.EncodedPropertyFieldKey != null ) {
 
-                                     CTermGUID=MMSQuery.aam;
+                                     CTermGUID=MMSQuery.EncodedPropertyFieldKey;
 
                                     if (resolveCache == null) {
                                         resolveCache = new Dictionary<string, ResolveCacheEntry>();

@@ -145,7 +145,7 @@ namespace d
             }
 
             /// <summary>The record's encoded key (the value the column stores).</summary>
-            internal string aam
+            internal string EncodedPropertyFieldKey
             {
                 get { return details.EncodedPropertyFieldKey; }
             }
