@@ -722,7 +722,7 @@ namespace BdcFields
                         // remains.
                         value = null;
 
-                        foreach (d.ColumnMapper.LookupEntry entry in resolution.aan)
+                        foreach (d.ColumnMapper.LookupEntry entry in resolution.SecondaryBdcValues)
                         {
                             if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {

@@ -883,7 +883,7 @@ namespace BdcFields
                         // this kind.
                         value = null;
 
-                        foreach (LookupEntry entry in resolution.aan)
+                        foreach (LookupEntry entry in resolution.SecondaryBdcValues)
                         {
                             if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {

@@ -151,7 +151,7 @@ namespace d
             }
 
             /// <summary>The record's secondary fields and values.</summary>
-            internal List<LookupEntry> aan
+            internal List<LookupEntry> SecondaryBdcValues
             {
                 get
                 {
