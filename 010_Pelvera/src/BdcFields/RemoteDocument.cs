@@ -724,7 +724,7 @@ namespace BdcFields
 
                         foreach (d.ColumnMapper.LookupEntry entry in resolution.SecondaryBdcValues)
                         {
-                            if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(entry.SecondaryFieldName, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 displayValue = entry.SecondaryFieldValue;
                                 value = displayValue;
@@ -732,7 +732,7 @@ namespace BdcFields
 
                             // FilterMap keys are URL-encoded names, so the entry name is encoded
                             // with the same scheme before the lookup.
-                            string encodedName = HttpUtility.UrlEncode(entry.aao);
+                            string encodedName = HttpUtility.UrlEncode(entry.SecondaryFieldName);
                             if (field.FilterMap.ContainsKey(encodedName) == true)
                             {
                                 string relatedDisplayValue = string.Empty;

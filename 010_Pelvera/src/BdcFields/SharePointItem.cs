@@ -885,13 +885,13 @@ namespace BdcFields
 
                         foreach (LookupEntry entry in resolution.SecondaryBdcValues)
                         {
-                            if (string.Equals(entry.aao, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
+                            if (string.Equals(entry.SecondaryFieldName, field.DefaultValue, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 displayValue = entry.SecondaryFieldValue;
                                 value = displayValue;
                             }
 
-                            string encodedName = HttpUtility.UrlEncode(entry.aao);
+                            string encodedName = HttpUtility.UrlEncode(entry.SecondaryFieldName);
                             if (field.FilterMap.ContainsKey(encodedName))
                             {
                                 string relatedDisplayValue = string.Empty;

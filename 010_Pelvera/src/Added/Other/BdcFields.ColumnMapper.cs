@@ -178,7 +178,7 @@ namespace d
             }
 
             /// <summary>The secondary field's name.</summary>
-            internal string aao
+            internal string SecondaryFieldName
             {
                 get { return details.SecondaryBdcFieldName; }
             }
