@@ -136,7 +136,7 @@ namespace BdcFields {
 
                                 // The source definition value 12 picks the plain colon-list
                                 // format; any other value uses the length-prefixed packed format.
-                                if (sourceDefinition.jgp27 == 12) {
+                                if (sourceDefinition.VersionMajor == 12) {
                                     MoveCharactorGeter(mmsMoveCharnsSrc, mmsMoveCharntChange);
                                 } else {
                                     CharactorMoveGeter(mmsMoveCharnsSrc, mmsMoveCharntChange);

@@ -187,7 +187,7 @@ namespace BdcFields
         }
 
         /// <summary>
-        /// Defaults to true. Read only by ResolveAudiences, and only when jgp27 equals 14.
+        /// Defaults to true. Read only by ResolveAudiences, and only when VersionMajor equals 14.
         /// </summary>
         public bool PreferRawNames
         {
@@ -1168,12 +1168,12 @@ namespace BdcFields
 
                                 try
                                 {
-                                    // When jgp27 equals 14 and raw names are not preferred, the
+                                    // When VersionMajor equals 14 and raw names are not preferred, the
                                     // candidate's own trimmed text is stored instead of the id the
                                     // service returned. If sourceDefinition is null, as after
                                     // Dispose, the exception is logged below and the service id is
                                     // kept.
-                                    if (sourceDefinition.jgp27 == 14)
+                                    if (sourceDefinition.VersionMajor == 14)
                                     {
                                         // Keep the name as given when raw names are not preferred
                                         if (!this.preferRawNames)

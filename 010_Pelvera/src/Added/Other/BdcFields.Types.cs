@@ -26,12 +26,6 @@ namespace BdcFields
         {
             get { return versionMajor; }
         }
-
-        /// <summary>The major version (12, 14 …) under the name BdcField and SiteContext read it by.</summary>
-        public int jgp27
-        {
-            get { return versionMajor; }
-        }
     }
 
     /// <summary>A sign-in session on a site url, made by RemoteAuthenticator.CreateSession.</summary>
