@@ -17,7 +17,7 @@ namespace App.Importing
 
     public partial class ResponseState
     {
-        private ContentItem rm, rk;
+        private ContentItem request, rk;
         private FileIdentity rl;
     }
 

@@ -70,8 +70,8 @@ namespace App.Importing
         /// </summary>
         public __n9571a7e38acef1757c493517.ContentItem Request
         {
-            get { return rm; }
-            set { rm = value; }
+            get { return request; }
+            set { request = value; }
         }
         public FileIdentity Body
         {
