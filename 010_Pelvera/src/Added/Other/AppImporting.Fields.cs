@@ -18,7 +18,7 @@ namespace App.Importing
     public partial class ResponseState
     {
         private ContentItem request, rk;
-        private FileIdentity rl;
+        private FileIdentity body;
     }
 
     public partial class CallContext

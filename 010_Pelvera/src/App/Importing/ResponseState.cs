@@ -75,8 +75,8 @@ namespace App.Importing
         }
         public FileIdentity Body
         {
-            get { return rl; }
-            set { rl = value; }
+            get { return body; }
+            set { body = value; }
         }
         public __n9571a7e38acef1757c493517.ContentItem Options
         {
