@@ -17,7 +17,7 @@ namespace App.Importing
 
     public partial class ResponseState
     {
-        private ContentItem request, rk;
+        private ContentItem request, options;
         private FileIdentity body;
     }
 

@@ -80,8 +80,8 @@ namespace App.Importing
         }
         public __n9571a7e38acef1757c493517.ContentItem Options
         {
-            get { return rk; }
-            set { rk = value; }
+            get { return options; }
+            set { options = value; }
         }
     }
 }
