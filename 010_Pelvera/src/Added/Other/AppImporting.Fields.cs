@@ -23,7 +23,7 @@ namespace App.Importing
 
     public partial class CallContext
     {
-        private ImportContext ql;
+        private ImportContext request;
         private ContentItem qi;
     }
 

@@ -87,8 +87,8 @@ namespace App.Importing
         /// </summary>
         public CallbackContracts.ImportContext Request
         {
-            get { return ql; }
-            set { ql = value; }
+            get { return request; }
+            set { request = value; }
         }
         public ItemInfo Response
         {
