@@ -24,7 +24,7 @@ namespace App.Importing
     public partial class CallContext
     {
         private ImportContext request;
-        private ContentItem qi;
+        private ContentItem options;
     }
 
     public partial class FolderQuery

@@ -97,8 +97,8 @@ namespace App.Importing
         }
         public __n9571a7e38acef1757c493517.ContentItem Options
         {
-            get { return qi; }
-            set { qi = value; }
+            get { return options; }
+            set { options = value; }
         }
         public bool IsEncrypted
         {
