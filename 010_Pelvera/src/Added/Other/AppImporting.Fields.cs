@@ -29,7 +29,7 @@ namespace App.Importing
 
     public partial class FolderQuery
     {
-        private ContentItem sm;
+        private ContentItem options;
         private Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption traversal;
         private DocumentExporter.FolderOption sn;
     }

@@ -98,8 +98,8 @@ namespace App.Importing
         }
         public __n9571a7e38acef1757c493517.ContentItem Options
         {
-            get { return sm; }
-            set { sm = value; }
+            get { return options; }
+            set { options = value; }
         }
         /// <summary>
         /// Traversal uses a field declared in another part of this partial class and keeps that
