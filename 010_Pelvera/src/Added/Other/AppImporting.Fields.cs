@@ -31,6 +31,6 @@ namespace App.Importing
     {
         private ContentItem options;
         private Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption traversal;
-        private DocumentExporter.FolderOption sn;
+        private DocumentExporter.FolderOption folderMode;
     }
 }

@@ -18,7 +18,7 @@ namespace App.Importing
             summary = string.Empty;
             // Folder mode defaults to updating the top folder only; traversal has no default set
             // here.
-            sn = DocumentExporter.FolderOption.UpdateTopFolderOnly;
+            folderMode = DocumentExporter.FolderOption.UpdateTopFolderOnly;
         }
 
 
@@ -112,8 +112,8 @@ namespace App.Importing
         }
         public DocumentExporter.FolderOption FolderMode
         {
-            get { return sn; }
-            set { sn = value; }
+            get { return folderMode; }
+            set { folderMode = value; }
         }
     }
 }
