@@ -4,14 +4,7 @@ namespace Export.Data
 {
     public partial class FileEntryTable
     {
-        /// <summary>The file ExportToFile writes (ExportPath).</summary>
-        public string ISAgWZ
-        {
-            get { return exportPath; }
-            set { exportPath = value; }
-        }
-
-        /// <summary>Writes the entries to ISAgWZ (ExportToFile).</summary>
+        /// <summary>Writes the entries to ExportPath (ExportToFile).</summary>
         public void fy()
         {
             ExportToFile();

@@ -933,7 +933,7 @@ namespace App.Models
             if (IsMetadataModified)
             {
                 // The writer target is set before fy runs.
-                Writer.ISAgWZ = base.GetTaskSettingsCSVFile();
+                Writer.ExportPath = base.GetTaskSettingsCSVFile();
                 Writer.fy();
                 if (CopyAttachmentsOnSave)
                 {
