@@ -4,12 +4,6 @@ namespace Export.Data
 {
     public partial class FileEntryTable
     {
-        /// <summary>Writes the entries to ExportPath (ExportToFile).</summary>
-        public void fy()
-        {
-            ExportToFile();
-        }
-
         /// <summary>Reads the entries from the task's file (LoadFromXml).</summary>
         public bool LoadFromFile()
         {

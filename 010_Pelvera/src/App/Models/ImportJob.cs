@@ -934,7 +934,7 @@ namespace App.Models
             {
                 // The writer target is set before fy runs.
                 Writer.ExportPath = base.GetTaskSettingsCSVFile();
-                Writer.fy();
+                Writer.ExportToFile();
                 if (CopyAttachmentsOnSave)
                 {
                     // Each attachment is copied beside the task only if its source exists, and it
