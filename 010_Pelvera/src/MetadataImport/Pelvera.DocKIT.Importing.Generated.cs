@@ -564,7 +564,7 @@ namespace MetadataImport
 			this.GetSettingsDataSet().Tables.Add(m_objPathSettings.InnerTable);
 			this.GetSettingsDataSet().Tables.Add(m_objSettings.SchemaTable);
 			this.GetSettingsDataSet().Tables.Add(m_objMappings.InnerTable);
-			this.GetSettingsDataSet().Tables.Add(m_objMappings.KAttG.InnerTable);
+			this.GetSettingsDataSet().Tables.Add(m_objMappings.Details.InnerTable);
 			this.GetSettingsDataSet().Tables.Add(m_objFields.Table);
 			this.GetSettingsDataSet().Tables.Add(m_objMoveRules.Schema);
 		}

@@ -323,7 +323,7 @@ namespace MetadataImport
         }
     }
 
-    /// <summary>The project's queries and their details (Details; ExportJob's names KAttG and InnerTable).</summary>
+    /// <summary>The project's queries and their details (Details; ExportJob's name InnerTable).</summary>
     public partial class QueryContext
     {
         private readonly DetailTable details;
@@ -340,11 +340,6 @@ namespace MetadataImport
         }
 
         public DetailTable Details
-        {
-            get { return details; }
-        }
-
-        public DetailTable KAttG
         {
             get { return details; }
         }
