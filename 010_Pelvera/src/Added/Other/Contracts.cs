@@ -55,7 +55,7 @@ namespace Contracts
         }
 
         /// <summary>An accessor a table keeps beside its row (CustomPropertySource's custom properties).</summary>
-        protected Export.Data.CustomPropertyAccessor KAtjC { get; set; }
+        protected Export.Data.CustomPropertyAccessor PropertyAccessor { get; set; }
 
         /// <summary>Starts the table with one attribute column per (name, type) pair.</summary>
         protected void CreateTable(string tableName, params object[] columns)

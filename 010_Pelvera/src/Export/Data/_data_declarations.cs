@@ -302,7 +302,7 @@ else
 #endregion
 }
 /// <summary>
-/// Two bool columns, plus a CustomPropertyAccessor that is kept in base.KAtjC rather than in the
+/// Two bool columns, plus a CustomPropertyAccessor that is kept in base.PropertyAccessor rather than in the
 /// table.
 /// </summary>
 public class CustomPropertySource : Contracts.EditableRowBase {
@@ -310,7 +310,7 @@ internal CustomPropertySource() {
 SettingsTable = new DataTable(ImportMessages.bbs());
 SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbr() , typeof (bool), "", MappingType.Attribute));
 SettingsTable.Columns.Add(new DataColumn(ImportMessages.bbq() , typeof (bool), "", MappingType.Attribute));
-base.KAtjC = new CustomPropertyAccessor();
+base.PropertyAccessor = new CustomPropertyAccessor();
 }
 #region Data Relations
 internal DataTable SchemaTable {get {return SettingsTable;}}
@@ -320,7 +320,7 @@ internal DataTable SchemaTable {get {return SettingsTable;}}
 /// Returns the accessor created in the constructor, not a value read from the row.
 /// </summary>
 public CustomPropertyAccessor Details {get {
-return base.KAtjC;}}
+return base.PropertyAccessor;}}
 public bool IsCompressed {get {
 
 if (!HasRow())			
