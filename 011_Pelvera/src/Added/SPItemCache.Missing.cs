@@ -132,7 +132,7 @@ namespace Pelvera.SharePoint.Core
             // The raw values of the fields that GetMetadataAsync read last.
             private Dictionary<SPFieldCache, string> lastFieldValues;
             // The item's properties as the list answer gave them (LoadProperties).
-            private XPathNavigator nfUR5;
+            private XPathNavigator propertiesNavigator;
             private RestClient _client;
 
             private string id { get { return ID; } set { ID = value; } }

@@ -74,7 +74,7 @@ namespace Pelvera.SharePoint.Core
                     // The navigator is cloned so the stored copy keeps its position even if the
                     // caller moves the original. GetItemPropertiesXmlAsync reads from this copy
                     // instead of sending a new request.
-                    nfUR5 = navigator.Clone();
+                    propertiesNavigator = navigator.Clone();
                 }
                 catch (Exception ex)
                 {
@@ -444,9 +444,9 @@ namespace Pelvera.SharePoint.Core
                     var query = (XPathNavigator)null;
                     // The clone taken in LoadProperties is cloned again so this read does not move
                     // the stored navigator.
-                    if (nfUR5 != null)
+                    if (propertiesNavigator != null)
                     {
-                        query = nfUR5.Clone();
+                        query = propertiesNavigator.Clone();
                     }
                     else
                     {
