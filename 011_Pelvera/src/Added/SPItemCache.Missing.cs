@@ -123,8 +123,8 @@ namespace Pelvera.SharePoint.Core
 
         private sealed partial class RestHandler
         {
-            // Values of the item's /file answer, read once through aqh.
-            private AsyncLazy<bool> aqh;
+            // Values of the item's /file answer, read once through fileLoad.
+            private AsyncLazy<bool> fileLoad;
             private long fileSize;
             private string fileName;
             private string fileServerRelativeUrl;

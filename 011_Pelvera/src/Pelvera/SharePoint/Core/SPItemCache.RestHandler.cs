@@ -19,9 +19,9 @@ namespace Pelvera.SharePoint.Core
             {
                 // PublicationOnly lets several threads run GetFilePropertiesAsync at once, and the
                 // first result to finish is the one kept. The file properties request may
-                // therefore be sent more than once, but every caller awaiting aqh sees the same
+                // therefore be sent more than once, but every caller awaiting fileLoad sees the same
                 // result.
-                aqh = new AsyncLazy<bool>(() =>
+                fileLoad = new AsyncLazy<bool>(() =>
                 {
                     return this.GetFilePropertiesAsync();
                 }, System.Threading.LazyThreadSafetyMode.PublicationOnly);
@@ -107,7 +107,7 @@ namespace Pelvera.SharePoint.Core
                             if (!string.IsNullOrWhiteSpace(text2))
                             {
                                 // The Guid constructor throws on malformed text. That is caught
-                                // below, the status becomes false, and aqh then keeps false for
+                                // below, the status becomes false, and fileLoad then keeps false for
                                 // every later caller.
                                 this.fileUniqueId = new Guid(text2);
                             }
@@ -127,9 +127,9 @@ namespace Pelvera.SharePoint.Core
                 if (parent.ContainingList.BaseType == SPBaseType.DocumentLibrary)
                 {
                     // File name, size, address and unique id for library items all come from the
-                    // one /file request behind aqh. If that request failed, the method falls
+                    // one /file request behind fileLoad. If that request failed, the method falls
                     // through and returns an empty string.
-                    if (await aqh.Value)
+                    if (await fileLoad.Value)
                     {
                         return this.fileName;
                     }
@@ -153,7 +153,7 @@ namespace Pelvera.SharePoint.Core
             {
                 if (parent.ContainingList.BaseType == SPBaseType.DocumentLibrary)
                 {
-                    if (await aqh.Value)
+                    if (await fileLoad.Value)
                     {
                         return this.fileSize;
                     }
@@ -295,7 +295,7 @@ namespace Pelvera.SharePoint.Core
             {
                 if (parent.ContainingList.BaseType == SPBaseType.DocumentLibrary)
                 {
-                    if (await aqh.Value)
+                    if (await fileLoad.Value)
                     {
                         return this.fileServerRelativeUrl;
                     }
@@ -408,7 +408,7 @@ namespace Pelvera.SharePoint.Core
                 {
                     // A failed file request in a library leads to the final return, so the caller
                     // gets a fresh random Guid that changes on every call instead of a stable id.
-                    if (await aqh.Value)
+                    if (await fileLoad.Value)
                     {
                         return this.fileUniqueId;
                     }
