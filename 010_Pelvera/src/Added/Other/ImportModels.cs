@@ -115,13 +115,6 @@ namespace Export.Data
         /// <summary>The project that holds the loader.</summary>
         public object Owner { get; set; }
 
-        /// <summary>Credentials and Owner under the names App.Models' ImportJob sets them by.</summary>
-        public string dhu
-        {
-            get { return Credentials; }
-            set { Credentials = value; }
-        }
-
         public object dht
         {
             get { return Owner; }

@@ -963,7 +963,7 @@ namespace App.Models
         public void InitializeMetadataLoader()
         {
             loader = new global::Export.Data.MetadataWriter(base.GetTaskType());
-            loader.dhu = base.GetTaskName();
+            loader.Credentials = base.GetTaskName();
             loader.dht = this;
             if (!IsPagedRead)
             {

@@ -572,7 +572,7 @@ namespace App.Models
 			}
 			if (base.GetTaskType() == Messages.bks())
 			{
-				this.Job.dhu = base.GetTaskName();
+				this.Job.Credentials = base.GetTaskName();
 				this.Job.hw();
 			}
 			return true;
@@ -660,7 +660,7 @@ namespace App.Models
 							{
 								return;
 							}
-							this.job.dhu = this.connectionTable.MetadataXmlElement;
+							this.job.Credentials = this.connectionTable.MetadataXmlElement;
 							this.job.dhv = this.connectionTable.MetadataXmlRoot;
 						}
 					}
@@ -670,7 +670,7 @@ namespace App.Models
 						{
 							return;
 						}
-						this.job.dhu = this.storage.Key;
+						this.job.Credentials = this.storage.Key;
 						this.job.dhv = this.storage.Value;
 						this.SkipJobStart = false;
 					}
@@ -681,7 +681,7 @@ namespace App.Models
 					{
 						return;
 					}
-					this.job.dhu = base.GetTaskName();
+					this.job.Credentials = base.GetTaskName();
 				}
 			}
 			if (!this.SkipJobStart)
