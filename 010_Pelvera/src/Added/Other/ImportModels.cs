@@ -114,11 +114,5 @@ namespace Export.Data
 
         /// <summary>The project that holds the loader.</summary>
         public object Owner { get; set; }
-
-        public object dht
-        {
-            get { return Owner; }
-            set { Owner = value; }
-        }
     }
 }

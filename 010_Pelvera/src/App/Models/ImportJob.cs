@@ -964,7 +964,7 @@ namespace App.Models
         {
             loader = new global::Export.Data.MetadataWriter(base.GetTaskType());
             loader.Credentials = base.GetTaskName();
-            loader.dht = this;
+            loader.Owner = this;
             if (!IsPagedRead)
             {
                 loader.LoadFromFile();
