@@ -11,13 +11,6 @@ namespace Export.Data
 {
     public partial class MetadataWriter
     {
-        /// <summary>The source's title (SourceTitle): a library's title, a restructure element's title.</summary>
-        public string dhv
-        {
-            get { return SourceTitle; }
-            set { SourceTitle = value; }
-        }
-
         /// <summary>Save under the name MetadataImportSet calls it by.</summary>
         public bool hw()
         {

@@ -661,7 +661,7 @@ namespace App.Models
 								return;
 							}
 							this.job.Credentials = this.connectionTable.MetadataXmlElement;
-							this.job.dhv = this.connectionTable.MetadataXmlRoot;
+							this.job.SourceTitle = this.connectionTable.MetadataXmlRoot;
 						}
 					}
 					else
@@ -671,7 +671,7 @@ namespace App.Models
 							return;
 						}
 						this.job.Credentials = this.storage.Key;
-						this.job.dhv = this.storage.Value;
+						this.job.SourceTitle = this.storage.Value;
 						this.SkipJobStart = false;
 					}
 				}
