@@ -11,11 +11,6 @@ namespace Export.Data
 {
     public partial class MetadataWriter
     {
-        /// <summary>Save under the name MetadataImportSet calls it by.</summary>
-        public bool hw()
-        {
-            return Save();
-        }
     }
 }
 

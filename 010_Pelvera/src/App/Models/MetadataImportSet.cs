@@ -573,7 +573,7 @@ namespace App.Models
 			if (base.GetTaskType() == Messages.bks())
 			{
 				this.Job.Credentials = base.GetTaskName();
-				this.Job.hw();
+				this.Job.Save();
 			}
 			return true;
 		}
