@@ -589,7 +589,7 @@ namespace MetadataImport
 				OutputWriter.dcc		= GetTaskSettingsCSVFile(); 
 				OutputWriter.adk();
 
-				Archive.dfq	= GetTaskSettingsProcessedItemsFile();
+				Archive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();
 				Archive.apj();
 
 				if(CopyFilesOnSave)
@@ -755,11 +755,11 @@ namespace MetadataImport
 		{
 			m_objArchive = new DataWriter(GetTaskType());
 
-			// With CopyFilesOnSave on, dfq stays unset and LoadFromFile is not called. Save sets dfq
+			// With CopyFilesOnSave on, SourceSitePhysicalPath stays unset and LoadFromFile is not called. Save sets it
 			// itself before calling apj.
 			if(!CopyFilesOnSave)
 			{
-				m_objArchive.dfq	= GetTaskSettingsProcessedItemsFile();
+				m_objArchive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();
 				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azl(),GetTaskSettingsProcessedItemsFile());
 				m_objArchive.LoadFromFile();
 			}

@@ -27,12 +27,6 @@ namespace MetadataImport
         /// <summary>The file the data is kept in.</summary>
         public string SourceSitePhysicalPath { get; set; }
 
-        public string dfq
-        {
-            get { return SourceSitePhysicalPath; }
-            set { SourceSitePhysicalPath = value; }
-        }
-
         /// <summary>The data's lines.</summary>
         public List<string> Lines
         {
