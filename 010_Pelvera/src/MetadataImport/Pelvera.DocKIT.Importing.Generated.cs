@@ -590,7 +590,7 @@ namespace MetadataImport
 				OutputWriter.adk();
 
 				Archive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();
-				Archive.apj();
+				Archive.SetDescription();
 
 				if(CopyFilesOnSave)
 				{
@@ -756,7 +756,7 @@ namespace MetadataImport
 			m_objArchive = new DataWriter(GetTaskType());
 
 			// With CopyFilesOnSave on, SourceSitePhysicalPath stays unset and LoadFromFile is not called. Save sets it
-			// itself before calling apj.
+			// itself before calling SetDescription.
 			if(!CopyFilesOnSave)
 			{
 				m_objArchive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();

@@ -64,11 +64,6 @@ namespace MetadataImport
             }
             File.WriteAllLines(SourceSitePhysicalPath, lines);
         }
-
-        public void apj()
-        {
-            SetDescription();
-        }
     }
 }
 
