@@ -584,9 +584,9 @@ namespace MetadataImport
 			}
 			if(HasChanges)
 			{
-				// dcc and dfq are set here because CreateFileWriter and CreateDataWriter leave
+				// DestinationSite and SourceSitePhysicalPath are set here because CreateFileWriter and CreateDataWriter leave
 				// them unset when CopyFilesOnSave is on.
-				OutputWriter.dcc		= GetTaskSettingsCSVFile(); 
+				OutputWriter.DestinationSite		= GetTaskSettingsCSVFile(); 
 				OutputWriter.adk();
 
 				Archive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();
@@ -742,11 +742,11 @@ namespace MetadataImport
 		{
 			m_objOutputWriter = new ExportFileHandler(GetTaskType());
 
-			// With CopyFilesOnSave on, dcc stays unset and LoadFromFile is not called. Save sets dcc
+			// With CopyFilesOnSave on, DestinationSite stays unset and LoadFromFile is not called. Save sets DestinationSite
 			// itself before calling adk.
 			if(!CopyFilesOnSave)
 			{
-				m_objOutputWriter.dcc = GetTaskSettingsCSVFile();
+				m_objOutputWriter.DestinationSite = GetTaskSettingsCSVFile();
 				Logging.LogManager.GetLogWriter().WriteToLog(ResourceStrings.azk(),ResourceStrings.azm(),GetTaskSettingsCSVFile());
 				m_objOutputWriter.LoadFromFile();
 			}
