@@ -587,7 +587,7 @@ namespace MetadataImport
 				// DestinationSite and SourceSitePhysicalPath are set here because CreateFileWriter and CreateDataWriter leave
 				// them unset when CopyFilesOnSave is on.
 				OutputWriter.DestinationSite		= GetTaskSettingsCSVFile(); 
-				OutputWriter.adk();
+				OutputWriter.SetDescription();
 
 				Archive.SourceSitePhysicalPath	= GetTaskSettingsProcessedItemsFile();
 				Archive.SetDescription();
@@ -743,7 +743,7 @@ namespace MetadataImport
 			m_objOutputWriter = new ExportFileHandler(GetTaskType());
 
 			// With CopyFilesOnSave on, DestinationSite stays unset and LoadFromFile is not called. Save sets DestinationSite
-			// itself before calling adk.
+			// itself before calling SetDescription.
 			if(!CopyFilesOnSave)
 			{
 				m_objOutputWriter.DestinationSite = GetTaskSettingsCSVFile();

@@ -178,7 +178,7 @@ namespace MetadataImport
     /// <summary>
     /// The export files of a working mode (ImportDocument.ExportHandler, ExportJob.OutputWriter): Export.Data's import log
     /// (FileEntryTable, ImportJob.ImportWriter) under these projects' names – the entries written to the task's list of
-    /// items (DestinationSite = ExportPath, SetDescription/adk = ExportToFile), read from its log file
+    /// items (DestinationSite = ExportPath, SetDescription = ExportToFile), read from its log file
     /// (LoadConfiguredDetails/LoadFromFile = LoadFromXml; ConfirmReportPath/dce), its auxiliary file being the error report
     /// (ReportPathForManualUse, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
     /// </summary>
@@ -195,11 +195,6 @@ namespace MetadataImport
         }
 
         public void SetDescription()
-        {
-            ExportToFile();
-        }
-
-        public void adk()
         {
             ExportToFile();
         }
