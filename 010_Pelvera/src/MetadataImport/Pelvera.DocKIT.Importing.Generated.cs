@@ -594,11 +594,11 @@ namespace MetadataImport
 
 				if(CopyFilesOnSave)
 				{
-					if(System.IO.File.Exists(OutputWriter.dce))
+					if(System.IO.File.Exists(OutputWriter.ConfirmReportPath))
 					{
 						// The third argument overwrites files that are already next to the
 						// project.
-						System.IO.File.Copy(OutputWriter.dce,GetTaskFolderPath() + ResourceStrings.azx(),true);
+						System.IO.File.Copy(OutputWriter.ConfirmReportPath,GetTaskFolderPath() + ResourceStrings.azx(),true);
 					}
 					// ReportPathForManualUse is preferred over dcf. Both go to the same target name, so only one of
 					// them is copied.

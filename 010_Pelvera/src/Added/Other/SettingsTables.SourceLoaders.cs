@@ -179,7 +179,7 @@ namespace MetadataImport
     /// The export files of a working mode (ImportDocument.ExportHandler, ExportJob.OutputWriter): Export.Data's import log
     /// (FileEntryTable, ImportJob.ImportWriter) under these projects' names – the entries written to the task's list of
     /// items (DestinationSite = ExportPath, SetDescription = ExportToFile), read from its log file
-    /// (LoadConfiguredDetails/LoadFromFile = LoadFromXml; ConfirmReportPath/dce), its auxiliary file being the error report
+    /// (LoadConfiguredDetails/LoadFromFile = LoadFromXml; ConfirmReportPath), its auxiliary file being the error report
     /// (ReportPathForManualUse, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
     /// </summary>
     public class ExportFileHandler : Export.Data.FileEntryTable
@@ -205,11 +205,6 @@ namespace MetadataImport
         }
 
         public string ConfirmReportPath
-        {
-            get { return LogFilePath; }
-        }
-
-        public string dce
         {
             get { return LogFilePath; }
         }
