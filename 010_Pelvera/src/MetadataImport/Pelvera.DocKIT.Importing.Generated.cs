@@ -600,15 +600,15 @@ namespace MetadataImport
 						// project.
 						System.IO.File.Copy(OutputWriter.ConfirmReportPath,GetTaskFolderPath() + ResourceStrings.azx(),true);
 					}
-					// ReportPathForManualUse is preferred over dcf. Both go to the same target name, so only one of
+					// ReportPathForManualUse is preferred over ErrorPath. Both go to the same target name, so only one of
 					// them is copied.
 					if(System.IO.File.Exists(OutputWriter.ReportPathForManualUse))
 					{
 						System.IO.File.Copy(OutputWriter.ReportPathForManualUse,GetTaskFolderPath() + ResourceStrings.azy(),true);
 					}
-					else if(System.IO.File.Exists(OutputWriter.dcf))
+					else if(System.IO.File.Exists(OutputWriter.ErrorPath))
 					{
-						System.IO.File.Copy(OutputWriter.dcf,GetTaskFolderPath() + ResourceStrings.azy(),true);
+						System.IO.File.Copy(OutputWriter.ErrorPath,GetTaskFolderPath() + ResourceStrings.azy(),true);
 					}	
 				}
 			}

@@ -180,7 +180,7 @@ namespace MetadataImport
     /// (FileEntryTable, ImportJob.ImportWriter) under these projects' names – the entries written to the task's list of
     /// items (DestinationSite = ExportPath, SetDescription = ExportToFile), read from its log file
     /// (LoadConfiguredDetails/LoadFromFile = LoadFromXml; ConfirmReportPath), its auxiliary file being the error report
-    /// (ReportPathForManualUse, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
+    /// (ReportPathForManualUse, ErrorPath). A handler made for a working mode alone is handed neither file.
     /// </summary>
     public class ExportFileHandler : Export.Data.FileEntryTable
     {
@@ -215,11 +215,6 @@ namespace MetadataImport
         }
 
         public string ErrorPath
-        {
-            get { return AuxiliaryFilePath; }
-        }
-
-        public string dcf
         {
             get { return AuxiliaryFilePath; }
         }
