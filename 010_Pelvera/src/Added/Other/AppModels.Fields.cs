@@ -4,7 +4,7 @@ namespace App.Models
 {
     public partial class MetadataImportSettings
     {
-        private FileNameTable eh;
+        private FileNameTable importProfiles;
         private EntryTable ei;
         private ColumnLookup YRzw9Z = new ColumnLookup();
     }

@@ -60,8 +60,8 @@ namespace App.Models {
             SettingsTable.PrimaryKey = new System.Data.DataColumn[] { column };
             
             // create related objects
-            eh = new FileNameTable();
-            // eh and ei are created once here. ImportProfiles and FieldMappings hand out these
+            importProfiles = new FileNameTable();
+            // importProfiles and ei are created once here. ImportProfiles and FieldMappings hand out these
             // same instances.
             ei = new EntryTable();
         }
@@ -391,7 +391,7 @@ namespace App.Models {
         public FileNameTable ImportProfiles
         {
             get {
-                return eh;
+                return importProfiles;
             }
         } 
     }
