@@ -5,7 +5,7 @@ namespace App.Models
     public partial class MetadataImportSettings
     {
         private FileNameTable importProfiles;
-        private EntryTable ei;
+        private EntryTable fieldMappings;
         private ColumnLookup YRzw9Z = new ColumnLookup();
     }
 

@@ -61,9 +61,9 @@ namespace App.Models {
             
             // create related objects
             importProfiles = new FileNameTable();
-            // importProfiles and ei are created once here. ImportProfiles and FieldMappings hand out these
+            // importProfiles and fieldMappings are created once here. ImportProfiles and FieldMappings hand out these
             // same instances.
-            ei = new EntryTable();
+            fieldMappings = new EntryTable();
         }
 
         /// <summary>
@@ -383,7 +383,7 @@ namespace App.Models {
         public EntryTable FieldMappings
         {
             get {
-                return ei;
+                return fieldMappings;
             }
         }
 
