@@ -6,7 +6,7 @@ namespace App.Models
     {
         private FileNameTable importProfiles;
         private EntryTable fieldMappings;
-        private ColumnLookup YRzw9Z = new ColumnLookup();
+        private ColumnLookup mappings = new ColumnLookup();
     }
 
     public partial class OptionsRow

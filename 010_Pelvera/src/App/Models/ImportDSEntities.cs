@@ -375,7 +375,7 @@ namespace App.Models {
         public ColumnLookup Mappings
         {
             get {
-                return YRzw9Z;
+                return mappings;
             }
         }
 
