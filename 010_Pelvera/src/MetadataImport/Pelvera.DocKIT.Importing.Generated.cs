@@ -299,7 +299,7 @@ namespace MetadataImport
 					{
 						if(GetTaskType() == ResourceStrings.azn())
 						{
-							if(agr)
+							if(checkDestinationPath)
 							{
 								strError			= ResourceStrings.baa();
 								blnHasErrorOccured	= true;
@@ -448,7 +448,7 @@ namespace MetadataImport
 					{
 						if(GetTaskType() == ResourceStrings.azn())
 						{
-							if(agr)
+							if(checkDestinationPath)
 							{
 								strError			= ResourceStrings.baa();
 								blnHasErrorOccured	= true;
@@ -484,7 +484,7 @@ namespace MetadataImport
 									strError			= ResourceStrings.bad();
 									blnHasErrorOccured	= true;
 								}
-								if(agr)
+								if(checkDestinationPath)
 								{
 									if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqj()) == -1)
 									{
