@@ -336,7 +336,7 @@ namespace MetadataImport
 								strError			= ResourceStrings.bac();
 								blnHasErrorOccured	= true;
 							}
-							if(agb == ResourceStrings.bai())
+							if(importMode == ResourceStrings.bai())
 							{
 									if(m_objMetadataTable.Columns.IndexOf(ResourceStrings.aqj()) == -1)
 									{

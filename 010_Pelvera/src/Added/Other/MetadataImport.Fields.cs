@@ -7,7 +7,7 @@ namespace MetadataImport
         // Whether the destination path column is required, and the import mode the metadata checks compare (the same
         // fields as App.Models' MetadataImportSet and Export.Data's MetadataDataSet: nothing sets them).
         private bool checkDestinationPath;
-        private string agb;
+        private string importMode;
     }
 
     public partial class ImportOptions2
