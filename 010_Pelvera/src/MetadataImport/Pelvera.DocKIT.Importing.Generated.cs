@@ -206,9 +206,9 @@ namespace MetadataImport
 			{
 				Settings.IsEnabled = false;
 			}
-			if(!OptionsTable.czt)
+			if(!OptionsTable.IsPathRequired)
 			{
-				OptionsTable.czt = false;
+				OptionsTable.IsPathRequired = false;
 			}
 			if(OptionsTable.czu == 30720)
 			{
@@ -239,9 +239,9 @@ namespace MetadataImport
 			{
 				Settings.IsEnabled = false;
 			}
-			if(!OptionsTable.czt)
+			if(!OptionsTable.IsPathRequired)
 			{
-				OptionsTable.czt = false;
+				OptionsTable.IsPathRequired = false;
 			}
 			if(OptionsTable.czu == 30720)
 			{

@@ -60,12 +60,6 @@ namespace MetadataImport
             set { WriteValue(nameof(AttachmentPathFormat), value, DefaultAttachmentPathFormat); }
         }
 
-        public bool czt
-        {
-            get { return IsPathRequired; }
-            set { IsPathRequired = value; }
-        }
-
         public int czu
         {
             get { return AttachmentPathFormat; }
