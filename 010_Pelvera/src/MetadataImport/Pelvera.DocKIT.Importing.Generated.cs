@@ -210,9 +210,9 @@ namespace MetadataImport
 			{
 				OptionsTable.IsPathRequired = false;
 			}
-			if(OptionsTable.czu == 30720)
+			if(OptionsTable.AttachmentPathFormat == 30720)
 			{
-				OptionsTable.czu = 30720;
+				OptionsTable.AttachmentPathFormat = 30720;
 			}
 			if(!Profile.S3WTtZ)
 			{
@@ -243,9 +243,9 @@ namespace MetadataImport
 			{
 				OptionsTable.IsPathRequired = false;
 			}
-			if(OptionsTable.czu == 30720)
+			if(OptionsTable.AttachmentPathFormat == 30720)
 			{
-				OptionsTable.czu = 30720;
+				OptionsTable.AttachmentPathFormat = 30720;
 			}
 			if(!Profile.S3WTtZ)
 			{

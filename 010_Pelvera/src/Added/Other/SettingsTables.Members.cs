@@ -59,12 +59,6 @@ namespace MetadataImport
             get { return ReadValue(nameof(AttachmentPathFormat), DefaultAttachmentPathFormat); }
             set { WriteValue(nameof(AttachmentPathFormat), value, DefaultAttachmentPathFormat); }
         }
-
-        public int czu
-        {
-            get { return AttachmentPathFormat; }
-            set { AttachmentPathFormat = value; }
-        }
     }
 
     /// <summary>The destination of the project: its production server and user, and the element the path source names
