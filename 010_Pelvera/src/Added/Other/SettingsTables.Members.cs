@@ -119,8 +119,7 @@ namespace a
         }
     }
 
-    /// <summary>The output settings of an import task: the folder its settings are kept in (SettingsPath; App.Models'
-    /// ImportJob sets it as dgs).</summary>
+    /// <summary>The output settings of an import task: the folder its settings are kept in (SettingsPath).</summary>
     public partial class ConnectionSettings
     {
         public ConnectionSettings()
@@ -132,12 +131,6 @@ namespace a
         {
             get { return ReadValue(nameof(SettingsPath), ""); }
             set { WriteValue(nameof(SettingsPath), value, ""); }
-        }
-
-        public string dgs
-        {
-            get { return SettingsPath; }
-            set { SettingsPath = value; }
         }
     }
 

@@ -974,11 +974,11 @@ namespace App.Models
         public void InitializeOutputSettings()
         {
             outputSettings = new a.ConnectionSettings();
-            // dgs is set only when the base returns a non-empty value. Otherwise OutputSettings
+            // SettingsPath is set only when the base returns a non-empty value. Otherwise OutputSettings
             // keeps its own default.
             if (!string.IsNullOrEmpty(base.GetSavedSettingsFile()))
             {
-                outputSettings.dgs = base.GetTaskFolderPath();
+                outputSettings.SettingsPath = base.GetTaskFolderPath();
             }
         }
 
