@@ -96,7 +96,7 @@ namespace BdcFields
         {
             get
             {
-                return (site.czh + ResourceStrings.Ρ() + path);
+                return (site.SiteUrl + ResourceStrings.Ρ() + path);
             }
         }
 
@@ -1545,7 +1545,7 @@ namespace BdcFields
             Pelvera.Dockit.Importing.ListManagement.Lists listService;
 
             listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
-            listService.Url = site.czh + ResourceStrings.arm();
+            listService.Url = site.SiteUrl + ResourceStrings.arm();
             listService.Credentials = site.Credentials;
             site.Authenticator.ApplyAuthToSoapClient(listService);
 
@@ -1746,7 +1746,7 @@ namespace BdcFields
                     queryOptions.InnerXml = ResourceStrings.Ғ();
 
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
-                    listService.Url = site.czh + ResourceStrings.ғ();
+                    listService.Url = site.SiteUrl + ResourceStrings.ғ();
                     listService.Credentials = site.Credentials;
                     site.Authenticator.ApplyAuthToSoapClient(listService);
 
@@ -1810,7 +1810,7 @@ namespace BdcFields
                 if (principalId == ResourceStrings.Щ())
                 {
                     userGroupService = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
-                    userGroupService.Url = site.czh + ResourceStrings.ё();
+                    userGroupService.Url = site.SiteUrl + ResourceStrings.ё();
                     userGroupService.Credentials = site.Credentials;
                     site.Authenticator.ApplyAuthToSoapClient(userGroupService);
                     error = "";

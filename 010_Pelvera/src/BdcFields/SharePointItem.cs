@@ -134,7 +134,7 @@ namespace BdcFields
         {
             get
             {
-                return string.Format(ResourceStrings.avq(), context.czh, serverUrl);
+                return string.Format(ResourceStrings.avq(), context.SiteUrl, serverUrl);
             }
         }
 
@@ -252,7 +252,7 @@ namespace BdcFields
                 batch.InnerXml = ResourceStrings.avj() + HttpUtility.HtmlEncode(fileName) + ResourceStrings.avk();
 
                 lists = new Lists();
-                lists.Url = context.czh + ResourceStrings.ғ();
+                lists.Url = context.SiteUrl + ResourceStrings.ғ();
                 lists.Credentials = context.Credentials;
                 context.Authenticator.ApplyAuthToSoapClient(lists);
 
@@ -1387,7 +1387,7 @@ namespace BdcFields
             string primaryValue, secondaryValue, lookupValue;
 
             Lists lists = new Lists();
-            lists.Url = context.czh + ResourceStrings.arm();
+            lists.Url = context.SiteUrl + ResourceStrings.arm();
             lists.Credentials = context.Credentials;
             context.Authenticator.ApplyAuthToSoapClient(lists);
 
@@ -1597,7 +1597,7 @@ namespace BdcFields
 
                     lists = new Lists();
 
-                    lists.Url = context.czh + ResourceStrings.ғ();
+                    lists.Url = context.SiteUrl + ResourceStrings.ғ();
                     lists.Credentials = context.Credentials;
                     context.Authenticator.ApplyAuthToSoapClient(lists);
                     result = lists.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
@@ -1666,7 +1666,7 @@ namespace BdcFields
                 if (userId == ResourceStrings.Щ())
                 {
                     userGroup = new UserGroup();
-                    userGroup.Url = context.czh + ResourceStrings.ё();
+                    userGroup.Url = context.SiteUrl + ResourceStrings.ё();
                     userGroup.Credentials = context.Credentials;
                     context.Authenticator.ApplyAuthToSoapClient(userGroup);
                     // The group lookup starts with an empty error, so messages from the two
