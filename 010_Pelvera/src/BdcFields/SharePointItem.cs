@@ -304,7 +304,7 @@ namespace BdcFields
             {
                 // The message names the library and the item so a failed batch can be traced to
                 // its file.
-                errorMessage = ex.Message + ResourceStrings.Ҝ() + library.deu + ResourceStrings.є() + serverUrl + ResourceStrings.ѕ();
+                errorMessage = ex.Message + ResourceStrings.Ҝ() + library.ListTitle + ResourceStrings.є() + serverUrl + ResourceStrings.ѕ();
 
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.ш(), ResourceStrings.avm(), errorMessage);
             }
