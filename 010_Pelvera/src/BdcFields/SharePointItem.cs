@@ -806,7 +806,7 @@ namespace BdcFields
             else if (kind == ResourceStrings.asy())
             {
                 valueType = 'S';
-                // context.sy both converts the value and produces displayValue, which then becomes
+                // context.ResolveAudiences both converts the value and produces displayValue, which then becomes
                 // the stored value.
                 error = context.ResolveAudiences(value, out displayValue);
                 value = displayValue;
