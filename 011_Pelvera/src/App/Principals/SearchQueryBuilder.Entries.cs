@@ -4,7 +4,6 @@ namespace Pelvera.SharePoint.Core
 {
     public partial class RuleInfo
     {
-        internal string vTVfa => InternalRule;
         internal SubRuleInfo xf { get => SubRule; set => SubRule = value; }
     }
 

@@ -139,7 +139,7 @@ namespace App.Principals
 
                         foreach (RuleEntry entry in entries)
                         {
-                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.vTVfa);
+                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
                             // A sub-rule exists only for a user-defined field that has an internal
                             // name. Only those rules are later checked against the managed
@@ -249,7 +249,7 @@ namespace App.Principals
 
                         foreach (RuleEntry entry in entries)
                         {
-                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.vTVfa);
+                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
                             if (entry.xf != null)
                                 rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.xg, entry.xf.V5SPPZ, entry.xf.xh,
@@ -406,7 +406,7 @@ namespace App.Principals
 
                         foreach (RuleEntry entry in entries)
                         {
-                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.vTVfa);
+                            Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
                             if (entry.xf != null)
                                 rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.xg, entry.xf.V5SPPZ,
