@@ -145,7 +145,7 @@ namespace App.Principals
                             // name. Only those rules are later checked against the managed
                             // properties.
                             if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.V5SPPZ,
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
                                     entry.xf.xh, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
 
                             searchRules.Rules.Add(rule);
@@ -252,7 +252,7 @@ namespace App.Principals
                             Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
                             if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.V5SPPZ, entry.xf.xh,
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName, entry.xf.xh,
                                     entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
 
                             searchRules.Rules.Add(rule);
@@ -409,7 +409,7 @@ namespace App.Principals
                             Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
                             if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.V5SPPZ,
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
                                     entry.xf.xh, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
 
                             searchRules.Rules.Add(rule);
