@@ -146,7 +146,7 @@ namespace App.Principals
                             // properties.
                             if (entry.xf != null)
                                 rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
-                                    entry.xf.xh, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
+                                    entry.xf.RuleOperator, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -252,7 +252,7 @@ namespace App.Principals
                             Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
                             if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName, entry.xf.xh,
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName, entry.xf.RuleOperator,
                                     entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
 
                             searchRules.Rules.Add(rule);
@@ -410,7 +410,7 @@ namespace App.Principals
 
                             if (entry.xf != null)
                                 rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
-                                    entry.xf.xh, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
+                                    entry.xf.RuleOperator, entry.xf.wcGBFZ, entry.xf.xi, entry.xf.xj);
 
                             searchRules.Rules.Add(rule);
                         }
