@@ -9,7 +9,6 @@ namespace Pelvera.SharePoint.Core
 
     public partial class SubRuleInfo
     {
-        internal string xi => Type;
         internal string xj => Relation;
     }
 }
