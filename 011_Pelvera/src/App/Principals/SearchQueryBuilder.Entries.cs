@@ -9,6 +9,5 @@ namespace Pelvera.SharePoint.Core
 
     public partial class SubRuleInfo
     {
-        internal string xj => Relation;
     }
 }

@@ -146,7 +146,7 @@ namespace App.Principals
                             // properties.
                             if (entry.xf != null)
                                 rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
-                                    entry.xf.RuleOperator, entry.xf.Value, entry.xf.Type, entry.xf.xj);
+                                    entry.xf.RuleOperator, entry.xf.Value, entry.xf.Type, entry.xf.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -253,7 +253,7 @@ namespace App.Principals
 
                             if (entry.xf != null)
                                 rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName, entry.xf.RuleOperator,
-                                    entry.xf.Value, entry.xf.Type, entry.xf.xj);
+                                    entry.xf.Value, entry.xf.Type, entry.xf.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -410,7 +410,7 @@ namespace App.Principals
 
                             if (entry.xf != null)
                                 rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
-                                    entry.xf.RuleOperator, entry.xf.Value, entry.xf.Type, entry.xf.xj);
+                                    entry.xf.RuleOperator, entry.xf.Value, entry.xf.Type, entry.xf.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
