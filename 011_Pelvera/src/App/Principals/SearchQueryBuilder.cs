@@ -144,9 +144,9 @@ namespace App.Principals
                             // A sub-rule exists only for a user-defined field that has an internal
                             // name. Only those rules are later checked against the managed
                             // properties.
-                            if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
-                                    entry.xf.RuleOperator, entry.xf.Value, entry.xf.Type, entry.xf.Relation);
+                            if (entry.SubRule != null)
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.SubRule.DisplayName, entry.SubRule.InternalName,
+                                    entry.SubRule.RuleOperator, entry.SubRule.Value, entry.SubRule.Type, entry.SubRule.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -251,9 +251,9 @@ namespace App.Principals
                         {
                             Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
-                            if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName, entry.xf.RuleOperator,
-                                    entry.xf.Value, entry.xf.Type, entry.xf.Relation);
+                            if (entry.SubRule != null)
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.SubRule.DisplayName, entry.SubRule.InternalName, entry.SubRule.RuleOperator,
+                                    entry.SubRule.Value, entry.SubRule.Type, entry.SubRule.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -408,9 +408,9 @@ namespace App.Principals
                         {
                             Pelvera.SharePoint.Core.Rules rule = new Pelvera.SharePoint.Core.Rules(entry.DisplayRule, entry.InternalRule);
 
-                            if (entry.xf != null)
-                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.xf.DisplayName, entry.xf.InternalName,
-                                    entry.xf.RuleOperator, entry.xf.Value, entry.xf.Type, entry.xf.Relation);
+                            if (entry.SubRule != null)
+                                rule.subRules = new Pelvera.SharePoint.Core.SubRules(entry.SubRule.DisplayName, entry.SubRule.InternalName,
+                                    entry.SubRule.RuleOperator, entry.SubRule.Value, entry.SubRule.Type, entry.SubRule.Relation);
 
                             searchRules.Rules.Add(rule);
                         }
@@ -578,7 +578,7 @@ namespace App.Principals
                 displayRule = string.Format(ResourceStrings.efl(), logicalOperator, propertyInfo.PropertyDisplayName, operatorName, StringExtensions.FormatEscaped(value));
                 entry = new RuleEntry(displayRule, internalRule);
                 // The sub-rule is carried on the entry so the caller can attach it to the rule.
-                entry.xf = subRule;
+                entry.SubRule = subRule;
             }
             catch (System.Exception ex)
             {
@@ -801,7 +801,7 @@ namespace App.Principals
 
                 entry = new RuleEntry(displayRule, internalRule);
                 // The sub-rule is carried on the entry so the caller can attach it to the rule.
-                entry.xf = subRule;
+                entry.SubRule = subRule;
             }
             catch (System.Exception ex)
             {
