@@ -579,7 +579,7 @@ namespace MetadataImport
 			}
 			if(GetTaskType() == ResourceStrings.ayu())
 			{
-				this.Exporter.dej		= GetTaskName();
+				this.Exporter.SourcePath		= GetTaskName();
 				this.Exporter.aip();
 			}
 			if(HasChanges)
@@ -704,14 +704,14 @@ namespace MetadataImport
 					if(GetSavedSettingsFile() == "")
 						return;
 
-					m_objExporter.dej			= GetTaskName();
+					m_objExporter.SourcePath			= GetTaskName();
 			}
 			else if(strSourceType == ResourceStrings.azn())
 			{
 					if(m_objPathSettings.z86OZ == "")
 						return;
 
-					m_objExporter.dej		= m_objPathSettings.z86OZ;
+					m_objExporter.SourcePath		= m_objPathSettings.z86OZ;
 					m_objExporter.dek		= m_objPathSettings.dae;
 					// Reset here so LoadFromFile below always runs for this source type, even after
 					// FillFromDatabase has set the flag.
@@ -724,7 +724,7 @@ namespace MetadataImport
 					if(m_objSettings.ElementName == "")
 						return;
 
-					m_objExporter.dej		= m_objSettings.ElementName;
+					m_objExporter.SourcePath		= m_objSettings.ElementName;
 					m_objExporter.dek		= m_objSettings.ElementText;
 			}
 			if(!IsDataLoaded)

@@ -227,12 +227,6 @@ namespace MetadataImport
         {
         }
 
-        public string dej
-        {
-            get { return SourcePath; }
-            set { SourcePath = value; }
-        }
-
         public string dek
         {
             get { return SourceTitle; }
