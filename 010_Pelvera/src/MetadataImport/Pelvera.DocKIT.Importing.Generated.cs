@@ -712,7 +712,7 @@ namespace MetadataImport
 						return;
 
 					m_objExporter.SourcePath		= m_objPathSettings.z86OZ;
-					m_objExporter.dek		= m_objPathSettings.dae;
+					m_objExporter.SourceTitle		= m_objPathSettings.dae;
 					// Reset here so LoadFromFile below always runs for this source type, even after
 					// FillFromDatabase has set the flag.
 					IsDataLoaded				= false;
@@ -725,7 +725,7 @@ namespace MetadataImport
 						return;
 
 					m_objExporter.SourcePath		= m_objSettings.ElementName;
-					m_objExporter.dek		= m_objSettings.ElementText;
+					m_objExporter.SourceTitle		= m_objSettings.ElementText;
 			}
 			if(!IsDataLoaded)
 				m_objExporter.LoadFromFile();

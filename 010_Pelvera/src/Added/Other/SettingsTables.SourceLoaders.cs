@@ -227,12 +227,6 @@ namespace MetadataImport
         {
         }
 
-        public string dek
-        {
-            get { return SourceTitle; }
-            set { SourceTitle = value; }
-        }
-
         public bool aip()
         {
             return Save();
