@@ -580,7 +580,7 @@ namespace MetadataImport
 			if(GetTaskType() == ResourceStrings.ayu())
 			{
 				this.Exporter.SourcePath		= GetTaskName();
-				this.Exporter.aip();
+				this.Exporter.Save();
 			}
 			if(HasChanges)
 			{

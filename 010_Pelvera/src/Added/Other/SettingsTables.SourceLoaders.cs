@@ -226,11 +226,6 @@ namespace MetadataImport
         public JobExporter(string workingMode) : base(workingMode)
         {
         }
-
-        public bool aip()
-        {
-            return Save();
-        }
     }
 
     /// <summary>The project's source: whether its site structure is fixed, and the environment server and user the
