@@ -144,7 +144,7 @@ namespace BdcFields
         public ReadOnlyCollection<SharePointItem> ChildItems
         {
             // ChildItems and FolderInfo share folderInfo. Whichever loads first decides what was
-            // filled, since LoadChildItems fills only adp and neither property reloads while
+            // filled, since LoadChildItems fills only folders and neither property reloads while
             // folderInfo is set.
             get
             {
@@ -1535,13 +1535,13 @@ namespace BdcFields
         private void LoadFolders()
         {
             folderInfo = new FolderData();
-            context.Authenticator.ParseChildItemsWithRefs(this, out folderInfo.adp, out folderInfo.files);
+            context.Authenticator.ParseChildItemsWithRefs(this, out folderInfo.folders, out folderInfo.files);
         }
 
         private void LoadChildItems()
         {
             folderInfo = new FolderData();
-            context.Authenticator.ParseChildItems(this, out folderInfo.adp);
+            context.Authenticator.ParseChildItems(this, out folderInfo.folders);
         }
 
         /// <summary>

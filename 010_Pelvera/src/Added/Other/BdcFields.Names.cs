@@ -52,23 +52,23 @@ namespace BdcFields
         }
     }
 
-    /// <summary>The sub-folders (adp) and files (files) of an item, as RemoteAuthenticator's listing fills them.</summary>
+    /// <summary>The sub-folders (folders) and files (files) of an item, as RemoteAuthenticator's listing fills them.</summary>
     public partial class FolderData : System.IDisposable
     {
-        internal System.Collections.Generic.List<SharePointItem> adp;
+        internal System.Collections.Generic.List<SharePointItem> folders;
         internal System.Collections.Generic.List<RemoteDocument> files;
 
         /// <summary>The sub-folders (SharePointItem.ChildItems).</summary>
         internal System.Collections.ObjectModel.ReadOnlyCollection<SharePointItem> dci
         {
-            get { return adp.AsReadOnly(); }
+            get { return folders.AsReadOnly(); }
         }
 
         public void Dispose()
         {
-            if (adp != null)
+            if (folders != null)
             {
-                adp.Clear();
+                folders.Clear();
             }
             if (files != null)
             {
