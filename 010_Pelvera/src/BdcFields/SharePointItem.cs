@@ -152,7 +152,7 @@ namespace BdcFields
                 {
                     LoadChildItems();
                 }
-                return folderInfo.dci;
+                return folderInfo.SubFolders;
             }
         }
 

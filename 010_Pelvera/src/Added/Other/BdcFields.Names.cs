@@ -59,7 +59,7 @@ namespace BdcFields
         internal System.Collections.Generic.List<RemoteDocument> files;
 
         /// <summary>The sub-folders (SharePointItem.ChildItems).</summary>
-        internal System.Collections.ObjectModel.ReadOnlyCollection<SharePointItem> dci
+        internal System.Collections.ObjectModel.ReadOnlyCollection<SharePointItem> SubFolders
         {
             get { return folders.AsReadOnly(); }
         }
