@@ -19,9 +19,9 @@ namespace App.IO
 		{
 			if (searchOption == SearchOption.AllDirectories)
 			{
-				return global::g.ac.GetFolderSize(path, -1, out fileCount, out directoryCount);
+				return global::g.NativeFileMethods.GetFolderSize(path, -1, out fileCount, out directoryCount);
 			}
-			return global::g.ac.GetFolderSize(path, 0, out fileCount, out directoryCount);
+			return global::g.NativeFileMethods.GetFolderSize(path, 0, out fileCount, out directoryCount);
 		}
 
 		/// <summary>
@@ -446,7 +446,7 @@ namespace App.IO
 			// The capacity of 255 is used first. If the second call reports a larger length, the
 			// buffer is allocated again at that size and the call repeated.
 			StringBuilder stringBuilder = new StringBuilder(255);
-			global::g.ac.GetShortPathName(fileName, stringBuilder, stringBuilder.Capacity);
+			global::g.NativeFileMethods.GetShortPathName(fileName, stringBuilder, stringBuilder.Capacity);
 			fileName = stringBuilder.ToString();
 			uint num = global::g.NativeMethods.GetLongPathName(fileName, stringBuilder, stringBuilder.Capacity);
 			if (num > 0u && (long)num < stringBuilder.Capacity)

@@ -84,7 +84,7 @@ namespace App.IO
 		private static SafeFileHandle OpenHandle(string path, FileMode mode, FileAccess access, FileShare share, FileOptions options)
 		{
 			g.NativeMethods.FileAccess fileAccess = LongPathNative.ToNativeAccess(access);
-			SafeFileHandle safeFileHandle = g.ac.CreateFile(path, fileAccess, (uint)share, IntPtr.Zero, (uint)mode, (uint)options, IntPtr.Zero);
+			SafeFileHandle safeFileHandle = g.NativeFileMethods.CreateFile(path, fileAccess, (uint)share, IntPtr.Zero, (uint)mode, (uint)options, IntPtr.Zero);
 			if (safeFileHandle.IsInvalid)
 			{
 				throw LongPathNative.CreateLastException();

@@ -1,7 +1,7 @@
-// Win32 declarations and helpers that the long-path file helpers of App.IO call (g.NativeMethods, g.ac); the
+// Win32 declarations and helpers that the long-path file helpers of App.IO call (g.NativeMethods, g.NativeFileMethods); the
 // first commit calls them and does not hold them. Written from their callers: each maps to the kernel32/shlwapi
 // function its call site implies. They run on Windows; under Mono the helpers take them only for paths past
-// MAX_PATH. ac.GetFolderSize (counting a folder's content) is managed code.
+// MAX_PATH. NativeFileMethods.GetFolderSize (counting a folder's content) is managed code.
 using System;
 using System.IO;
 using System.Runtime.InteropServices;
@@ -118,7 +118,7 @@ namespace g
         }
     }
 
-    internal static class ac
+    internal static class NativeFileMethods
     {
         [DllImport("kernel32.dll", EntryPoint = "CreateFileW", CharSet = CharSet.Unicode, SetLastError = true)]
         internal static extern SafeFileHandle CreateFile(string lpFileName, NativeMethods.FileAccess dwDesiredAccess, uint dwShareMode, IntPtr lpSecurityAttributes, uint dwCreationDisposition, uint dwFlagsAndAttributes, IntPtr hTemplateFile);
