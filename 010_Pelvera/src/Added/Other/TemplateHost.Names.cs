@@ -5,7 +5,7 @@ namespace MetadataImport
 {
     public abstract partial class TemplateHost
     {
-        /// <summary>The task type, which picks the handlers (__n092b…).</summary>
+        /// <summary>The task type, which picks the handlers (GetTaskType).</summary>
         protected string GetWorkingMode()
         {
             return TaskType;
