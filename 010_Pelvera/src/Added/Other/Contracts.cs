@@ -233,7 +233,7 @@ namespace Evaluation
     }
 
     /// <summary>MetadataImport's import project (ExportJob): an import task's settings, read by the names App.Models'
-    /// task settings use too (ExportContracts.ImportTaskBase: GetSettingsDataSet, GetTaskType, __n935c…, SetSaveRequested …).</summary>
+    /// task settings use too (ExportContracts.ImportTaskBase: GetSettingsDataSet, GetTaskType, GetTaskName, SetSaveRequested …).</summary>
     public abstract class ImportProjectBase : ExportContracts.ImportTaskBase
     {
         protected ImportProjectBase(string projectName, string structureXml) : base(projectName, structureXml)

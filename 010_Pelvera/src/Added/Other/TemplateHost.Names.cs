@@ -41,7 +41,7 @@ namespace MetadataImport
             return TaskSettingsFolderPath;
         }
 
-        /// <summary>The task name, which identifies the task to the source handler (__n935c…).</summary>
+        /// <summary>The task name, which identifies the task to the source handler (GetTaskName).</summary>
         protected string GetDocumentStorageServer()
         {
             return TaskName;
