@@ -35,7 +35,7 @@ namespace MetadataImport
             SetDirty(value);
         }
 
-        /// <summary>The task's folder, where the reports are copied (__ne2ec…).</summary>
+        /// <summary>The task's folder, where the reports are copied (GetTaskFolderPath).</summary>
         protected string GetSynchronizedTextFilePath()
         {
             return TaskSettingsFolderPath;
