@@ -53,7 +53,7 @@ namespace MetadataImport
             return TaskSettingsCSVFile;
         }
 
-        /// <summary>The task's list of processed items, the table handler's file (__n24a8…).</summary>
+        /// <summary>The task's list of processed items, the table handler's file (GetTaskSettingsProcessedItemsFile).</summary>
         protected string GetSourceSite()
         {
             return TaskSettingsProcessedItemsFile;
