@@ -649,7 +649,7 @@ namespace DocumentImport
 			public bool MatchesType(ActivityLogEntry entry)
 			{
 				// Ordinal and case-sensitive. Two null values compare equal.
-				return string.Equals(entry.dof, entryType);
+				return string.Equals(entry.EntryType, entryType);
 			}
 		}
 		
@@ -661,7 +661,7 @@ namespace DocumentImport
 			
 			public bool MatchesScope(ActivityLogEntry entry)
 			{
-				return string.Equals(entry.dof, scope);
+				return string.Equals(entry.EntryType, scope);
 			}
 		}
 		

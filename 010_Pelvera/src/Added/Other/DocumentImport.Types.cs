@@ -30,10 +30,10 @@ namespace DocumentImport
     {
     }
 
-    /// <summary>A row of the activity log, by its type (dof).</summary>
+    /// <summary>A row of the activity log, by its type (EntryType).</summary>
     public class ActivityLogEntry
     {
-        public string dof;
+        public string EntryType;
     }
 
     /// <summary>An imported item's row by its url (Url).</summary>
