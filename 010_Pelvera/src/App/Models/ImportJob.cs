@@ -1475,7 +1475,7 @@ namespace App.Models
         /// <returns><c>true</c> if stored; otherwise, <c>false</c>.</returns>
         public bool ApplyMappingSettings(MappingSettings settings)
         {
-            // Runs before any fg call.
+            // Runs before any AddEntry call.
             SourceSettings.FieldMappings.ClearEntries();
             MetadataSettings metadata = settings.MetadataSettings;
             try
