@@ -932,7 +932,7 @@ namespace App.Models
             }
             if (IsMetadataModified)
             {
-                // The writer target is set before fy runs.
+                // The writer target is set before ExportToFile runs.
                 Writer.ExportPath = base.GetTaskSettingsCSVFile();
                 Writer.ExportToFile();
                 if (CopyAttachmentsOnSave)
