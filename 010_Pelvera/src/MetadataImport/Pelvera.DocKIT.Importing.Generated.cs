@@ -694,7 +694,7 @@ namespace MetadataImport
 		}
 		public void CreateExporter()
 		{
-			// Each branch returns early when its key value is empty, which leaves dej unset and
+			// Each branch returns early when its key value is empty, which leaves SourcePath unset and
 			// skips LoadFromFile.
 			m_objExporter		= new JobExporter(GetTaskType());
 
