@@ -257,7 +257,7 @@ namespace DocumentImport
 				if (ColumnRegistry.dbw.Count > 0)
 				{
 					listsService = new Lists();
-					listsService.Url = ColumnRegistry.GxUdFZ.Site.czh + Resources.ResourceStrings.ғ();
+					listsService.Url = ColumnRegistry.GxUdFZ.Site.SiteUrl + Resources.ResourceStrings.ғ();
 					listsService.Credentials = bo;
 					ColumnRegistry.GxUdFZ.Site.Authenticator.ApplyAuthToSoapClient(listsService);
 					document = new XmlDocument();
