@@ -20,7 +20,7 @@ namespace App.Importing
         private Dictionary<string, CacheKey> aep, aer;
         private Dictionary<CacheKey, StringCollection> aeq;
         private Dictionary<CacheKey, CacheKey> itemLinks;
-        private CacheKey aee, sdTYiZ, aef;
+        private CacheKey aee, secondaryItem, aef;
     }
 
     /// <summary>A source column and the library field it matches.</summary>

@@ -251,7 +251,7 @@ namespace App.Importing
                                         // Special-field detection compares GetInternalName() ordinally and
                                         // case-sensitively. The three cases are exclusive for one
                                         // field, but across fields the last match wins: aee,
-                                        // sdTYiZ and aef hold the last matching field, or stay
+                                        // secondaryItem and aef hold the last matching field, or stay
                                         // null. aef also requires GetFieldTypeName() to
                                         // equal awk().
                                         try
@@ -279,7 +279,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -457,7 +457,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -576,7 +576,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -709,7 +709,7 @@ namespace App.Importing
                                                 )
                                         )
                                         {
-                                            sdTYiZ =
+                                            secondaryItem =
                                                 listField;
                                         }
                                         else if (
@@ -1108,7 +1108,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -1435,7 +1435,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                sdTYiZ =
+                                                secondaryItem =
                                                     listField;
                                             }
                                             else if (
@@ -1623,7 +1623,7 @@ namespace App.Importing
         /// Null when no field's GetInternalName() equals awi(); when several do, it holds the last one in
         /// field order.
         /// </summary>
-        public CacheKey SecondaryItem { get { return sdTYiZ; } }
+        public CacheKey SecondaryItem { get { return secondaryItem; } }
 
         /// <summary>
         /// Needs both GetInternalName() equal to awj() and GetFieldTypeName() equal to awk().
