@@ -16,7 +16,7 @@ namespace App.Importing
         private Dictionary<CacheKey, string> itemLabels;
         private Dictionary<DataColumn, CacheKey> aeo;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, lookupMappings;
-        private List<CacheKey> aeg, systemMetadataFields, unmappedItems;
+        private List<CacheKey> mappedItems, systemMetadataFields, unmappedItems;
         private Dictionary<string, CacheKey> aep, aer;
         private Dictionary<CacheKey, StringCollection> aeq;
         private Dictionary<CacheKey, CacheKey> itemLinks;

@@ -95,7 +95,7 @@ namespace App.Importing
 
                 reservedNames = new System.Collections.Generic.List<string>();
 
-                aeg = new System.Collections.Generic.List<CacheKey>();
+                mappedItems = new System.Collections.Generic.List<CacheKey>();
 
                 aep = new Dictionary<string, CacheKey>();
 
@@ -208,7 +208,7 @@ namespace App.Importing
                                             // aeo holds at most one field per column. The first
                                             // field to match a column keeps it, and later fields
                                             // matching the same column are not recorded against
-                                            // it. In this branch they are still added to aeg and
+                                            // it. In this branch they are still added to mappedItems and
                                             // passed to AddTermValues.
                                             if (
                                                 !aeo
@@ -231,17 +231,17 @@ namespace App.Importing
                                                 );
 
 
-                                            // aeg is kept free of duplicates under CacheKey
+                                            // mappedItems is kept free of duplicates under CacheKey
                                             // equality. It backs MappedItems and is consulted
                                             // before a field may enter unmappedItems.
                                             if (
-                                                !aeg
+                                                !mappedItems
                                                     .Contains(
                                                         matchedField
                                                     )
                                             )
                                             {
-                                                aeg
+                                                mappedItems
                                                     .Add(
                                                         matchedField
                                                     );
@@ -356,9 +356,9 @@ namespace App.Importing
 
                                         // A field enters unmappedItems only when all of these hold:
                                         // IsValueRequired() is true, its GetInternalName() is
-                                        // not a reserved name (ignoring case), it is not in aeg,
+                                        // not a reserved name (ignoring case), it is not in mappedItems,
                                         // its GetInternalName() is not in processedNames, and it is not
-                                        // listed already. This check must come after the aeg and
+                                        // listed already. This check must come after the mappedItems and
                                         // processedNames updates for the same field, or mapped
                                         // fields would also be reported as unmapped.
                                         if (
@@ -373,7 +373,7 @@ namespace App.Importing
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
-                                            !aeg
+                                            !mappedItems
                                                 .Contains(listField)
                                             &&
                                             !processedNames.Contains(
@@ -400,8 +400,8 @@ namespace App.Importing
                             }
                             else
                             {
-                                // No source columns: nothing is added to aeo or aeg, so the unmappedItems
-                                // check below has no need to test aeg.
+                                // No source columns: nothing is added to aeo or mappedItems, so the unmappedItems
+                                // check below has no need to test mappedItems.
                                 foreach (
                                     CacheKey
                                         listField
@@ -653,7 +653,7 @@ namespace App.Importing
                         else
                         {
                             // ImportSelected in mode zero: no column or mapping matching happens.
-                            // aeo, aeg and the mapping dictionaries stay empty, and fields are
+                            // aeo, mappedItems and the mapping dictionaries stay empty, and fields are
                             // only classified.
                             foreach (
                                 CacheKey
@@ -1059,18 +1059,18 @@ namespace App.Importing
                                                 }
                                             }
 
-                                            // The field goes into aeg even when mapping.type
+                                            // The field goes into mappedItems even when mapping.type
                                             // matched none of the six types. Such a field is
                                             // recorded in no mapping dictionary but still never
                                             // reaches unmappedItems.
                                             if (
-                                                !aeg
+                                                !mappedItems
                                                     .Contains(
                                                         matchedField
                                                     )
                                             )
                                             {
-                                                aeg
+                                                mappedItems
                                                     .Add(
                                                         matchedField
                                                     );
@@ -1176,7 +1176,7 @@ namespace App.Importing
                                         }
 
 
-                                        // Here aeg holds fields matched through a mapping, so a
+                                        // Here mappedItems holds fields matched through a mapping, so a
                                         // mapped field is kept out of unmappedItems.
                                         if (
                                             listField
@@ -1190,7 +1190,7 @@ namespace App.Importing
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
-                                            !aeg
+                                            !mappedItems
                                                 .Contains(listField)
                                             &&
                                             !processedNames.Contains(
@@ -1277,7 +1277,7 @@ namespace App.Importing
 
                                                 columnField = columnMatches.First().@field;
 
-                                                // Unlike the mode-zero column branch, aeg and
+                                                // Unlike the mode-zero column branch, mappedItems and
                                                 // AddTermValues are reached only when this field is
                                                 // the one that adds the column to aeo. If an earlier
                                                 // field already claimed the column, this field gains
@@ -1287,9 +1287,9 @@ namespace App.Importing
                                                 {
                                                     aeo.Add(column, columnField);
 
-                                                    if (!aeg.Contains(columnField))
+                                                    if (!mappedItems.Contains(columnField))
                                                     {
-                                                        aeg.Add(columnField);
+                                                        mappedItems.Add(columnField);
                                                     }
 
                                                     AddTermValues(columnField);
@@ -1402,9 +1402,9 @@ namespace App.Importing
                                                 }
                                             }
 
-                                            if (!aeg.Contains(matchedField))
+                                            if (!mappedItems.Contains(matchedField))
                                             {
-                                                aeg.Add(matchedField);
+                                                mappedItems.Add(matchedField);
                                             }
 
                                             AddTermValues(matchedField);
@@ -1515,7 +1515,7 @@ namespace App.Importing
                                                     .InvariantCultureIgnoreCase
                                             )
                                             &&
-                                            !aeg
+                                            !mappedItems
                                                 .Contains(listField)
                                             &&
                                             !processedNames.Contains(
@@ -1604,10 +1604,10 @@ namespace App.Importing
         public System.Collections.Generic.List<CacheKey> UnmappedItems { get { return unmappedItems; } }
 
         /// <summary>
-        /// AsReadOnly wraps aeg without copying: later additions show through, but callers cannot
+        /// AsReadOnly wraps mappedItems without copying: later additions show through, but callers cannot
         /// add or remove entries.
         /// </summary>
-        public ReadOnlyCollection<CacheKey> MappedItems { get { return aeg.AsReadOnly(); } }
+        public ReadOnlyCollection<CacheKey> MappedItems { get { return mappedItems.AsReadOnly(); } }
 
         public Dictionary<string, CacheKey> ItemsByName { get { return aep; } }
 
