@@ -97,7 +97,7 @@ namespace App.Importing
 
                 mappedItems = new System.Collections.Generic.List<CacheKey>();
 
-                aep = new Dictionary<string, CacheKey>();
+                itemsByName = new Dictionary<string, CacheKey>();
 
                 aer = new Dictionary<string, CacheKey>();
 
@@ -1609,7 +1609,7 @@ namespace App.Importing
         /// </summary>
         public ReadOnlyCollection<CacheKey> MappedItems { get { return mappedItems.AsReadOnly(); } }
 
-        public Dictionary<string, CacheKey> ItemsByName { get { return aep; } }
+        public Dictionary<string, CacheKey> ItemsByName { get { return itemsByName; } }
 
         public Dictionary<string, CacheKey> ItemsByAlias { get { return aer; } }
 
