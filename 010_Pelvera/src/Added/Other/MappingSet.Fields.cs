@@ -17,7 +17,7 @@ namespace App.Importing
         private Dictionary<DataColumn, CacheKey> aeo;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, lookupMappings;
         private List<CacheKey> mappedItems, systemMetadataFields, unmappedItems;
-        private Dictionary<string, CacheKey> itemsByName, aer;
+        private Dictionary<string, CacheKey> itemsByName, itemsByAlias;
         private Dictionary<CacheKey, StringCollection> aeq;
         private Dictionary<CacheKey, CacheKey> itemLinks;
         private CacheKey aee, secondaryItem, aef;

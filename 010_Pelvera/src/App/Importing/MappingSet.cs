@@ -99,7 +99,7 @@ namespace App.Importing
 
                 itemsByName = new Dictionary<string, CacheKey>();
 
-                aer = new Dictionary<string, CacheKey>();
+                itemsByAlias = new Dictionary<string, CacheKey>();
 
                 aeq = new System.Collections.Generic.Dictionary<CacheKey, StringCollection>();
 
@@ -1611,7 +1611,7 @@ namespace App.Importing
 
         public Dictionary<string, CacheKey> ItemsByName { get { return itemsByName; } }
 
-        public Dictionary<string, CacheKey> ItemsByAlias { get { return aer; } }
+        public Dictionary<string, CacheKey> ItemsByAlias { get { return itemsByAlias; } }
 
         /// <summary>
         /// Null when no field's GetInternalName() equals Л(); when several do, it holds the last one in
