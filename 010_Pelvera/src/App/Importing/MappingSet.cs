@@ -250,7 +250,7 @@ namespace App.Importing
 
                                         // Special-field detection compares GetInternalName() ordinally and
                                         // case-sensitively. The three cases are exclusive for one
-                                        // field, but across fields the last match wins: aee,
+                                        // field, but across fields the last match wins: titleItem,
                                         // secondaryItem and aef hold the last matching field, or stay
                                         // null. aef also requires GetFieldTypeName() to
                                         // equal awk().
@@ -266,7 +266,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -444,7 +444,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -563,7 +563,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -696,7 +696,7 @@ namespace App.Importing
                                                 )
                                         )
                                         {
-                                            aee =
+                                            titleItem =
                                                 listField;
                                         }
                                         else if (
@@ -1095,7 +1095,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -1422,7 +1422,7 @@ namespace App.Importing
                                                     )
                                             )
                                             {
-                                                aee =
+                                                titleItem =
                                                     listField;
                                             }
                                             else if (
@@ -1617,7 +1617,7 @@ namespace App.Importing
         /// Null when no field's GetInternalName() equals Л(); when several do, it holds the last one in
         /// field order.
         /// </summary>
-        public CacheKey TitleItem { get { return aee; } }
+        public CacheKey TitleItem { get { return titleItem; } }
 
         /// <summary>
         /// Null when no field's GetInternalName() equals awi(); when several do, it holds the last one in
