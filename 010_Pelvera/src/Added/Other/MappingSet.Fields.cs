@@ -20,7 +20,7 @@ namespace App.Importing
         private Dictionary<string, CacheKey> itemsByName, itemsByAlias;
         private Dictionary<CacheKey, StringCollection> aeq;
         private Dictionary<CacheKey, CacheKey> itemLinks;
-        private CacheKey titleItem, secondaryItem, aef;
+        private CacheKey titleItem, secondaryItem, categoryItem;
     }
 
     /// <summary>A source column and the library field it matches.</summary>

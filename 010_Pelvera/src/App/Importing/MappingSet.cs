@@ -251,8 +251,8 @@ namespace App.Importing
                                         // Special-field detection compares GetInternalName() ordinally and
                                         // case-sensitively. The three cases are exclusive for one
                                         // field, but across fields the last match wins: titleItem,
-                                        // secondaryItem and aef hold the last matching field, or stay
-                                        // null. aef also requires GetFieldTypeName() to
+                                        // secondaryItem and categoryItem hold the last matching field, or stay
+                                        // null. categoryItem also requires GetFieldTypeName() to
                                         // equal awk().
                                         try
                                         {
@@ -297,7 +297,7 @@ namespace App.Importing
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -475,7 +475,7 @@ namespace App.Importing
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -594,7 +594,7 @@ namespace App.Importing
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -727,7 +727,7 @@ namespace App.Importing
                                             )
                                         )
                                         {
-                                            aef =
+                                            categoryItem =
                                                 listField;
                                         }
 
@@ -1126,7 +1126,7 @@ namespace App.Importing
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -1453,7 +1453,7 @@ namespace App.Importing
                                                 )
                                             )
                                             {
-                                                aef =
+                                                categoryItem =
                                                     listField;
                                             }
 
@@ -1629,7 +1629,7 @@ namespace App.Importing
         /// Needs both GetInternalName() equal to awj() and GetFieldTypeName() equal to awk().
         /// Null when no field qualifies, otherwise the last qualifying field.
         /// </summary>
-        public CacheKey CategoryItem { get { return aef; } }
+        public CacheKey CategoryItem { get { return categoryItem; } }
 
         public Dictionary<CacheKey, CacheKey> ItemLinks { get { return itemLinks; } }
 
