@@ -18,7 +18,7 @@ namespace App.Importing
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, lookupMappings;
         private List<CacheKey> mappedItems, systemMetadataFields, unmappedItems;
         private Dictionary<string, CacheKey> itemsByName, itemsByAlias;
-        private Dictionary<CacheKey, StringCollection> aeq;
+        private Dictionary<CacheKey, StringCollection> itemValueLists;
         private Dictionary<CacheKey, CacheKey> itemLinks;
         private CacheKey titleItem, secondaryItem, categoryItem;
     }

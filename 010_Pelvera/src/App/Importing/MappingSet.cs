@@ -101,7 +101,7 @@ namespace App.Importing
 
                 itemsByAlias = new Dictionary<string, CacheKey>();
 
-                aeq = new System.Collections.Generic.Dictionary<CacheKey, StringCollection>();
+                itemValueLists = new System.Collections.Generic.Dictionary<CacheKey, StringCollection>();
 
                 systemMetadataFields = new List<CacheKey>();
 
@@ -1639,7 +1639,7 @@ namespace App.Importing
         /// The setter swaps the whole dictionary; later AddTermValues calls write into whichever
         /// dictionary is set at that time.
         /// </summary>
-        public System.Collections.Generic.Dictionary<CacheKey, StringCollection> ItemValueLists { get { return aeq; } set { aeq = value; } }
+        public System.Collections.Generic.Dictionary<CacheKey, StringCollection> ItemValueLists { get { return itemValueLists; } set { itemValueLists = value; } }
 
         /// <summary>
         /// Keys are the source DataColumn objects, compared by reference; each column appears at
@@ -1749,7 +1749,7 @@ namespace App.Importing
         /// <summary>
         /// Builds a value list only for fields whose GetFieldTypeName() equals auq() or
         /// aur(), ignoring case. The values are copied into a new StringCollection at call time, so
-        /// later changes to the field's own collection do not show in aeq. Example: a field with 3
+        /// later changes to the field's own collection do not show in itemValueLists. Example: a field with 3
         /// values gives an array of length 3 and a collection of 3 entries in the same order,
         /// duplicates included.
         /// </summary>
@@ -1769,9 +1769,9 @@ namespace App.Importing
 
                 // The first call for a field wins. Repeat calls for the same field from other
                 // branches build a collection and then discard it.
-                if (!aeq.ContainsKey(listField))
+                if (!itemValueLists.ContainsKey(listField))
                 {
-                    aeq
+                    itemValueLists
                         .Add(
                             listField,
                             valueCollection
