@@ -14,7 +14,7 @@ namespace App.Importing
         private FileIdentity libraryIdentity;
         private ColumnMappingSettings columnMappingSettings;
         private Dictionary<CacheKey, string> itemLabels;
-        private Dictionary<DataColumn, CacheKey> aeo;
+        private Dictionary<DataColumn, CacheKey> columnItems;
         private Dictionary<MappingColumns, CacheKey> aek, aem, ael, numberMappings, aen, lookupMappings;
         private List<CacheKey> mappedItems, systemMetadataFields, unmappedItems;
         private Dictionary<string, CacheKey> itemsByName, itemsByAlias;

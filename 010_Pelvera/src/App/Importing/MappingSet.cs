@@ -76,7 +76,7 @@ namespace App.Importing
             {
                 libraryIdentity = identity;
 
-                aeo = new Dictionary<DataColumn, CacheKey>();
+                columnItems = new Dictionary<DataColumn, CacheKey>();
 
                 aen = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
@@ -205,19 +205,19 @@ namespace App.Importing
                                                         .@field;
 
 
-                                            // aeo holds at most one field per column. The first
+                                            // columnItems holds at most one field per column. The first
                                             // field to match a column keeps it, and later fields
                                             // matching the same column are not recorded against
                                             // it. In this branch they are still added to mappedItems and
                                             // passed to AddTermValues.
                                             if (
-                                                !aeo
+                                                !columnItems
                                                     .ContainsKey(
                                                         column
                                                     )
                                             )
                                             {
-                                                aeo
+                                                columnItems
                                                     .Add(
                                                         column,
                                                         matchedField
@@ -400,7 +400,7 @@ namespace App.Importing
                             }
                             else
                             {
-                                // No source columns: nothing is added to aeo or mappedItems, so the unmappedItems
+                                // No source columns: nothing is added to columnItems or mappedItems, so the unmappedItems
                                 // check below has no need to test mappedItems.
                                 foreach (
                                     CacheKey
@@ -653,7 +653,7 @@ namespace App.Importing
                         else
                         {
                             // ImportSelected in mode zero: no column or mapping matching happens.
-                            // aeo, mappedItems and the mapping dictionaries stay empty, and fields are
+                            // columnItems, mappedItems and the mapping dictionaries stay empty, and fields are
                             // only classified.
                             foreach (
                                 CacheKey
@@ -824,7 +824,7 @@ namespace App.Importing
                             )
                             {
                                 // ImportSelected in mapping mode: only user mappings are
-                                // consulted, never source columns, so aeo stays empty on this
+                                // consulted, never source columns, so columnItems stays empty on this
                                 // path.
                                 foreach (
                                     CacheKey
@@ -1216,7 +1216,7 @@ namespace App.Importing
                             {
                                 // Other metadata options in mapping mode: source columns are
                                 // matched first, then user mappings, and a mapping can displace a
-                                // direct column match from aeo.
+                                // direct column match from columnItems.
                                 foreach (
                                     CacheKey
                                         listField
@@ -1261,7 +1261,7 @@ namespace App.Importing
 
                                         // Direct column matching must run before mapping matching
                                         // in this branch, because the mapping step below removes
-                                        // columns from aeo. In the reverse order the direct match
+                                        // columns from columnItems. In the reverse order the direct match
                                         // would add back a column that a mapping had already
                                         // claimed.
                                         if (columns != null)
@@ -1279,13 +1279,13 @@ namespace App.Importing
 
                                                 // Unlike the mode-zero column branch, mappedItems and
                                                 // AddTermValues are reached only when this field is
-                                                // the one that adds the column to aeo. If an earlier
+                                                // the one that adds the column to columnItems. If an earlier
                                                 // field already claimed the column, this field gains
                                                 // nothing from the direct match and can still end up
                                                 // in unmappedItems.
-                                                if (!aeo.ContainsKey(column))
+                                                if (!columnItems.ContainsKey(column))
                                                 {
-                                                    aeo.Add(column, columnField);
+                                                    columnItems.Add(column, columnField);
 
                                                     if (!mappedItems.Contains(columnField))
                                                     {
@@ -1331,15 +1331,15 @@ namespace App.Importing
                                             {
                                                 // For an awr() mapping, the source column whose name
                                                 // equals the mapping's Destination, ignoring case,
-                                                // is dropped from aeo. That column is then imported
+                                                // is dropped from columnItems. That column is then imported
                                                 // through aek only, not also as a direct column
                                                 // match. Remove runs only after the Keys check, so a
                                                 // column that was never added is left alone.
                                                 DataColumn destinationColumn = columns.Find(theColumn => string.Equals(theColumn.ColumnName, mapping.Destination, StringComparison.InvariantCultureIgnoreCase));
 
-                                                if (destinationColumn != null && aeo.Keys.Contains(destinationColumn))
+                                                if (destinationColumn != null && columnItems.Keys.Contains(destinationColumn))
                                                 {
-                                                    aeo.Remove(destinationColumn);
+                                                    columnItems.Remove(destinationColumn);
                                                 }
 
                                                 if (!aek.ContainsKey(mapping))
@@ -1391,14 +1391,14 @@ namespace App.Importing
                                                 {
                                                     // For any mapping type, the column whose name equals
                                                     // GetDisplayName() exactly (ordinal, case-sensitive) is
-                                                    // removed from aeo, so the user mapping takes over
+                                                    // removed from columnItems, so the user mapping takes over
                                                     // from the direct column match made earlier for this
                                                     // field. A column that matched only ignoring case,
                                                     // or only through the buq()/bxa() replacement, stays
-                                                    // in aeo unless the awr() branch above removed it.
+                                                    // in columnItems unless the awr() branch above removed it.
                                                     // Dictionary.Remove on an absent key returns false
                                                     // and does not throw.
-                                                    aeo.Remove(exactColumn);
+                                                    columnItems.Remove(exactColumn);
                                                 }
                                             }
 
@@ -1645,7 +1645,7 @@ namespace App.Importing
         /// Keys are the source DataColumn objects, compared by reference; each column appears at
         /// most once.
         /// </summary>
-        public Dictionary<DataColumn, CacheKey> ColumnItems { get { return aeo; } }
+        public Dictionary<DataColumn, CacheKey> ColumnItems { get { return columnItems; } }
 
         /// <summary>
         /// The mapping dictionaries are returned live and keyed by mapping entry, with the targeted
