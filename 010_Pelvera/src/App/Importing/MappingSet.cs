@@ -80,7 +80,7 @@ namespace App.Importing
 
                 aen = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                aek = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                textMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
                 lookupMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
@@ -895,7 +895,7 @@ namespace App.Importing
                                                         .mapping;
 
                                             // mapping.type, compared ignoring case, selects
-                                            // exactly one dictionary. awr() goes to aek
+                                            // exactly one dictionary. awr() goes to textMappings
                                             // (TextMappings), aws() to aem (DateMappings), awt()
                                             // to ael (UserMappings), awu() to numberMappings
                                             // (NumberMappings), awv() to aen (ChoiceMappings) and
@@ -915,13 +915,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !aek
+                                                    !textMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    aek
+                                                    textMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1332,7 +1332,7 @@ namespace App.Importing
                                                 // For an awr() mapping, the source column whose name
                                                 // equals the mapping's Destination, ignoring case,
                                                 // is dropped from columnItems. That column is then imported
-                                                // through aek only, not also as a direct column
+                                                // through textMappings only, not also as a direct column
                                                 // match. Remove runs only after the Keys check, so a
                                                 // column that was never added is left alone.
                                                 DataColumn destinationColumn = columns.Find(theColumn => string.Equals(theColumn.ColumnName, mapping.Destination, StringComparison.InvariantCultureIgnoreCase));
@@ -1342,9 +1342,9 @@ namespace App.Importing
                                                     columnItems.Remove(destinationColumn);
                                                 }
 
-                                                if (!aek.ContainsKey(mapping))
+                                                if (!textMappings.ContainsKey(mapping))
                                                 {
-                                                    aek.Add(mapping, matchedField);
+                                                    textMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awt(), StringComparison.InvariantCultureIgnoreCase))
@@ -1651,7 +1651,7 @@ namespace App.Importing
         /// The mapping dictionaries are returned live and keyed by mapping entry, with the targeted
         /// field as the value. A mapping appears in at most one of them, chosen by its type.
         /// </summary>
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> TextMappings { get { return aek; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> TextMappings { get { return textMappings; } }
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> ChoiceMappings { get { return aen; } }
 
