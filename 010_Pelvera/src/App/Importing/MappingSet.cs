@@ -78,7 +78,7 @@ namespace App.Importing
 
                 columnItems = new Dictionary<DataColumn, CacheKey>();
 
-                aen = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                choiceMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
                 textMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
@@ -898,7 +898,7 @@ namespace App.Importing
                                             // exactly one dictionary. awr() goes to textMappings
                                             // (TextMappings), aws() to aem (DateMappings), awt()
                                             // to ael (UserMappings), awu() to numberMappings
-                                            // (NumberMappings), awv() to aen (ChoiceMappings) and
+                                            // (NumberMappings), awv() to choiceMappings (ChoiceMappings) and
                                             // aww() to lookupMappings (LookupMappings). Each dictionary
                                             // keeps the first field stored for a given mapping
                                             // entry.
@@ -1019,13 +1019,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !aen
+                                                    !choiceMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    aen
+                                                    choiceMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1370,9 +1370,9 @@ namespace App.Importing
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awv(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!aen.ContainsKey(mapping))
+                                                if (!choiceMappings.ContainsKey(mapping))
                                                 {
-                                                    aen.Add(mapping, matchedField);
+                                                    choiceMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.aww(), StringComparison.InvariantCultureIgnoreCase))
@@ -1653,7 +1653,7 @@ namespace App.Importing
         /// </summary>
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> TextMappings { get { return textMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> ChoiceMappings { get { return aen; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> ChoiceMappings { get { return choiceMappings; } }
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> LookupMappings { get { return lookupMappings; } }
 
