@@ -86,7 +86,7 @@ namespace App.Importing
 
                 numberMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                aem = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                dateMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
                 ael = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
@@ -896,7 +896,7 @@ namespace App.Importing
 
                                             // mapping.type, compared ignoring case, selects
                                             // exactly one dictionary. awr() goes to textMappings
-                                            // (TextMappings), aws() to aem (DateMappings), awt()
+                                            // (TextMappings), aws() to dateMappings (DateMappings), awt()
                                             // to ael (UserMappings), awu() to numberMappings
                                             // (NumberMappings), awv() to choiceMappings (ChoiceMappings) and
                                             // aww() to lookupMappings (LookupMappings). Each dictionary
@@ -941,13 +941,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !aem
+                                                    !dateMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    aem
+                                                    dateMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1356,9 +1356,9 @@ namespace App.Importing
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.aws(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!aem.ContainsKey(mapping))
+                                                if (!dateMappings.ContainsKey(mapping))
                                                 {
-                                                    aem.Add(mapping, matchedField);
+                                                    dateMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awu(), StringComparison.InvariantCultureIgnoreCase))
@@ -1659,7 +1659,7 @@ namespace App.Importing
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> NumberMappings { get { return numberMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> DateMappings { get { return aem; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> DateMappings { get { return dateMappings; } }
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> UserMappings { get { return ael; } }
 
