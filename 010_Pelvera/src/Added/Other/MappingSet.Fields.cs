@@ -15,7 +15,7 @@ namespace App.Importing
         private ColumnMappingSettings columnMappingSettings;
         private Dictionary<CacheKey, string> itemLabels;
         private Dictionary<DataColumn, CacheKey> columnItems;
-        private Dictionary<MappingColumns, CacheKey> textMappings, dateMappings, ael, numberMappings, choiceMappings, lookupMappings;
+        private Dictionary<MappingColumns, CacheKey> textMappings, dateMappings, userMappings, numberMappings, choiceMappings, lookupMappings;
         private List<CacheKey> mappedItems, systemMetadataFields, unmappedItems;
         private Dictionary<string, CacheKey> itemsByName, itemsByAlias;
         private Dictionary<CacheKey, StringCollection> itemValueLists;

@@ -88,7 +88,7 @@ namespace App.Importing
 
                 dateMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
-                ael = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
+                userMappings = new Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey>();
 
 
                 extraNames = new System.Collections.Generic.List<string>();
@@ -897,7 +897,7 @@ namespace App.Importing
                                             // mapping.type, compared ignoring case, selects
                                             // exactly one dictionary. awr() goes to textMappings
                                             // (TextMappings), aws() to dateMappings (DateMappings), awt()
-                                            // to ael (UserMappings), awu() to numberMappings
+                                            // to userMappings (UserMappings), awu() to numberMappings
                                             // (NumberMappings), awv() to choiceMappings (ChoiceMappings) and
                                             // aww() to lookupMappings (LookupMappings). Each dictionary
                                             // keeps the first field stored for a given mapping
@@ -967,13 +967,13 @@ namespace App.Importing
                                             )
                                             {
                                                 if (
-                                                    !ael
+                                                    !userMappings
                                                         .ContainsKey(
                                                             mapping
                                                         )
                                                 )
                                                 {
-                                                    ael
+                                                    userMappings
                                                         .Add(
                                                             mapping,
                                                             matchedField
@@ -1349,9 +1349,9 @@ namespace App.Importing
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.awt(), StringComparison.InvariantCultureIgnoreCase))
                                             {
-                                                if (!ael.ContainsKey(mapping))
+                                                if (!userMappings.ContainsKey(mapping))
                                                 {
-                                                    ael.Add(mapping, matchedField);
+                                                    userMappings.Add(mapping, matchedField);
                                                 }
                                             }
                                             else if (String.Equals(mapping.type, ImportMessages.aws(), StringComparison.InvariantCultureIgnoreCase))
@@ -1661,7 +1661,7 @@ namespace App.Importing
 
         public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> DateMappings { get { return dateMappings; } }
 
-        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> UserMappings { get { return ael; } }
+        public Dictionary<Pelvera.DocKIT.Controls.MappingColumns, CacheKey> UserMappings { get { return userMappings; } }
 
         #endregion
 
