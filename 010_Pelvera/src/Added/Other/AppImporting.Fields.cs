@@ -11,7 +11,7 @@ namespace App.Importing
     public partial class SyncRequest
     {
         private NamedField[] po, pp;
-        private ImportContext pq;
+        private ImportContext envelope;
         private Dictionary<CacheKey, StringCollection> pr;
     }
 

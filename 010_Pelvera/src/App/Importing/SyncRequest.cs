@@ -32,8 +32,8 @@ namespace App.Importing
         /// </summary>
         public CallbackContracts.ImportContext Envelope
         {
-            get { return pq; }
-            set { pq = value; }
+            get { return envelope; }
+            set { envelope = value; }
         }
         public __n9571a7e38acef1757c493517.NamedField[] Entries
         {
