@@ -10,7 +10,7 @@ namespace App.Importing
 {
     public partial class SyncRequest
     {
-        private NamedField[] po, pp;
+        private NamedField[] entries, pp;
         private ImportContext envelope;
         private Dictionary<CacheKey, StringCollection> pr;
     }

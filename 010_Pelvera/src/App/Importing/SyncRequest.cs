@@ -37,8 +37,8 @@ namespace App.Importing
         }
         public __n9571a7e38acef1757c493517.NamedField[] Entries
         {
-            get { return po; }
-            set { po = value; }
+            get { return entries; }
+            set { entries = value; }
         }
         public __n9571a7e38acef1757c493517.NamedField[] Sources
         {
