@@ -10,7 +10,7 @@ namespace App.Importing
 {
     public partial class SyncRequest
     {
-        private NamedField[] entries, pp;
+        private NamedField[] entries, sources;
         private ImportContext envelope;
         private Dictionary<CacheKey, StringCollection> pr;
     }

@@ -42,8 +42,8 @@ namespace App.Importing
         }
         public __n9571a7e38acef1757c493517.NamedField[] Sources
         {
-            get { return pp; }
-            set { pp = value; }
+            get { return sources; }
+            set { sources = value; }
         }
         /// <summary>
         /// Mappings keys use CacheKey, so lookups depend on that type's equality rules.
