@@ -12,7 +12,7 @@ namespace App.Importing
     {
         private NamedField[] entries, sources;
         private ImportContext envelope;
-        private Dictionary<CacheKey, StringCollection> pr;
+        private Dictionary<CacheKey, StringCollection> mappings;
     }
 
     public partial class ResponseState

@@ -50,8 +50,8 @@ namespace App.Importing
         /// </summary>
         public System.Collections.Generic.Dictionary<CacheKey, System.Collections.Specialized.StringCollection> Mappings
         {
-            get { return pr; }
-            set { pr = value; }
+            get { return mappings; }
+            set { mappings = value; }
         }
         public ItemInfo Result
         {
