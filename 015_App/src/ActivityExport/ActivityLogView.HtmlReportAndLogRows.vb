@@ -20,7 +20,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
                 StartExport(CType(e.nDYHUZ(), __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f))
             Case StringResources.cqf()
                 processStatusUpdater1.SetMarqueeStyle(True)
-                processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cqd(), 100)
+                processStatusUpdater1.ShowStatusText(StringResources.cqd(), 100)
         End Select
     End Sub
 
@@ -483,7 +483,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnEndPage()
-            Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cmm(), 100)
+            Me.solution.processStatusUpdater1.ShowStatusText(StringResources.cmm(), 100)
             Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' Update accepts the rows it writes, so a row is not inserted again at a later page
             ' end.
@@ -622,7 +622,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnEndPage()
-            Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cme(), 100)
+            Me.solution.processStatusUpdater1.ShowStatusText(StringResources.cme(), 100)
             Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' The table must hold only added rows, because Update has only an insert command to
             ' run.
@@ -802,7 +802,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnEndPage()
-            Me.solution.processStatusUpdater1.__na8681e1addc28b345904a4d2(StringResources.cmm(), 100)
+            Me.solution.processStatusUpdater1.ShowStatusText(StringResources.cmm(), 100)
             Me.solution.processStatusUpdater1.SetMarqueeStyle(True)
             ' Update runs only InsertCommand, so the table must hold only added rows; a modified
             ' or deleted row makes Update throw because no update or delete command is set. Update

@@ -243,7 +243,7 @@ Namespace ActivityReports
                                     End If
 
                                     itemCountLog = itemCountLog + 1
-                                    ProgressHelper.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
+                                    ProgressHelper.ShowStatusText(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
 
                                     ' Stops the current page as soon as this returns True; the
                                     ' outer loop then ends after this page.
@@ -339,7 +339,7 @@ Namespace ActivityReports
                             End If
 
                             itemCountLog = itemCountLog + 1
-                            ProgressHelper.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
+                            ProgressHelper.ShowStatusText(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
 
                             If (ProgressHelper.__n63503696df3665f66c9c53e2()) Then Exit While
                         End While
@@ -357,7 +357,7 @@ Namespace ActivityReports
                     End If
                 End If
 
-                ProgressHelper.__na8681e1addc28b345904a4d2(ReportStrings.cwg, 100)
+                ProgressHelper.ShowStatusText(ReportStrings.cwg, 100)
             Catch ex As Exception
                 Logging.LogManager.Instance.WriteToLog(ReportStrings.csc, ReportStrings.cyi, ReportStrings.cwz, ex.Message)
             Finally

@@ -530,7 +530,7 @@ Namespace WizardViews
             SetBusy(busy)
         End Sub
 
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percent As Integer)
+        Public Sub ShowStatusText(ByVal statusText As String, ByVal percent As Integer)
             UpdateProgress(statusText, percent)
         End Sub
 

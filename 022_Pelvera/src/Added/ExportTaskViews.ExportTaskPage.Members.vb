@@ -98,7 +98,7 @@ Namespace ExportTaskViews
     Friend Module ProgressWindowNames
 
         <Extension()>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal updater As ProcessStatusUpdater, ByVal statusText As String, ByVal percentageCompleted As Integer)
+        Public Sub ShowStatusText(ByVal updater As ProcessStatusUpdater, ByVal statusText As String, ByVal percentageCompleted As Integer)
             updater.OnProcessStatusUpdate(statusText, percentageCompleted)
         End Sub
 

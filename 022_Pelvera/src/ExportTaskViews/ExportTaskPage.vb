@@ -365,12 +365,12 @@ Partial Public Class ExportTaskPage
     Private Sub LoadReport()
 
         ' Progress is reported at 0 and 100 around the report load, with no steps in between.
-        ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cqn(), 0)
+        ProgressWindow.ShowStatusText(MessageText.cqn(), 0)
 
         Dim report As New TaskReportPage(TaskName, TaskType, CType(CType(reportSection, IActivityPageView).ContentView, WebBrowser), ActivityLogPath & MessageText.cku())
         report.Load()
 
-        ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cqn(), 100)
+        ProgressWindow.ShowStatusText(MessageText.cqn(), 100)
 
     End Sub
 
@@ -626,7 +626,7 @@ Partial Public Class ExportTaskPage
                             libraryIndex += 1
                             ' Progress is the share of libraries done, so the 3rd of 4 reports 75.
                             ' libraryCount is at least 1 inside this loop.
-                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.ShowStatusText(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
                         Else
 
                             If libraryRows.Length > 0 Then
@@ -645,7 +645,7 @@ Partial Public Class ExportTaskPage
                                 writer.AppendRow(New Object() {String.Empty, String.Empty}, False)
                             End If
                             libraryIndex += 1
-                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
+                            ProgressWindow.ShowStatusText(writer.ProcessText, CInt(libraryIndex / libraryCount * 100))
                         End If
                     Next
                 End If
@@ -657,7 +657,7 @@ Partial Public Class ExportTaskPage
             ' CommitBatch hands over the collected rows; for the table writers this is the adapter
             ' update into the sheet.
             writer.OnEndPage()
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cpl(), ex.Message)
@@ -852,7 +852,7 @@ Partial Public Class ExportTaskPage
             End If
 
             writer.OnEndPage()
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.coo(), MessageText.clt(), ex.Message)
         Finally
@@ -1003,7 +1003,7 @@ Partial Public Class ExportTaskPage
                                 processed += 1
                                 ' The "/" operator divides as Double, so 2 of 3 rows gives 66.67,
                                 ' which CInt turns into 67.
-                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
+                                ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
                                 ' This exits only the inner loop. The Finally still commits the
                                 ' partial batch, and the check after the Try then ends the outer
                                 ' loop.
@@ -1038,7 +1038,7 @@ Partial Public Class ExportTaskPage
                         ' sheet column order instead.
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, (severity = -5))
                         processed += 1
-                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
+                        ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
                         If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
                 End If
@@ -1047,7 +1047,7 @@ Partial Public Class ExportTaskPage
                 writer.AppendRow(New Object() {String.Empty, MessageText.com()}, False)
             End If
 
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
             writer.OnEnd()
 
         Catch ex As Exception
@@ -1161,7 +1161,7 @@ Partial Public Class ExportTaskPage
                                 Dim secondValue As Double = 0.0
                                 writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                                 processed += 1
-                                ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
+                                ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
                                 If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                             End While
                         Catch ex As Exception
@@ -1179,7 +1179,7 @@ Partial Public Class ExportTaskPage
                         Dim secondValue As Double = 0.0
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                         processed += 1
-                        ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
+                        ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
                         If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                     End While
                 End If
@@ -1190,7 +1190,7 @@ Partial Public Class ExportTaskPage
 
             ' Completion is reported under clk(), the caption the metadata GridRowWriter is
             ' created with.
-            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.clk(), 100)
+            ProgressWindow.ShowStatusText(MessageText.clk(), 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
@@ -1281,7 +1281,7 @@ Partial Public Class ExportTaskPage
                             ' sheet table.
                             writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                             processed += 1
-                            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, CInt(processed / batchSize * 100))
+                            ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
                             If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
                         End While
                     Catch ex As Exception
@@ -1295,7 +1295,7 @@ Partial Public Class ExportTaskPage
             Else
                 writer.AppendRow(New Object() {MessageText.cni()}, False)
             End If
-            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cnj(), 100)
+            ProgressWindow.ShowStatusText(MessageText.cnj(), 100)
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
@@ -1452,7 +1452,7 @@ Partial Public Class ExportTaskPage
             End If
 
             writer.OnEndPage()
-            ProgressWindow.__na8681e1addc28b345904a4d2(writer.ProcessText, 100)
+            ProgressWindow.ShowStatusText(writer.ProcessText, 100)
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cmz(), ex.Message)
         Finally
@@ -1755,7 +1755,7 @@ Partial Public Class ExportTaskPage
         Dim command As OleDb.OleDbCommand = Nothing
         Dim connection As OleDb.OleDbConnection = Nothing
         Try
-            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.ckh(), 0)
+            ProgressWindow.ShowStatusText(MessageText.ckh(), 0)
 
             ' A workbook already at fileName is deleted first, so no sheets from an earlier save
             ' end up in the new file.
@@ -1817,7 +1817,7 @@ Partial Public Class ExportTaskPage
             LoadLibrarySettings(settingsWriter)
             settingsWriter.Dispose()
 
-            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.ckh(), 100)
+            ProgressWindow.ShowStatusText(MessageText.ckh(), 100)
 
 
         Catch ex As Exception
@@ -1857,7 +1857,7 @@ Partial Public Class ExportTaskPage
 
         Try
 
-            ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cke(), 0)
+            ProgressWindow.ShowStatusText(MessageText.cke(), 0)
 
             connection = New OleDb.OleDbConnection(connectionString)
             connection.Open()
@@ -2082,7 +2082,7 @@ Partial Public Class ExportTaskPage
         End Sub
 
         Public Sub CommitBatch() Implements IRowWriter.OnEndPage
-            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
+            owner.ProgressWindow.ShowStatusText(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjw())
         End Sub
@@ -2208,7 +2208,7 @@ Partial Public Class ExportTaskPage
         End Sub
 
         Public Sub CommitBatch() Implements IRowWriter.OnEndPage
-            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cjs(), 100)
+            owner.ProgressWindow.ShowStatusText(MessageText.cjs(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjn())
         End Sub
@@ -2353,7 +2353,7 @@ Partial Public Class ExportTaskPage
         ''' it.
         ''' </summary>
         Public Sub CommitBatch() Implements IRowWriter.OnEndPage
-            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
+            owner.ProgressWindow.ShowStatusText(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cjl())
             If connection IsNot Nothing Then
@@ -2528,7 +2528,7 @@ Partial Public Class ExportTaskPage
         End Sub
 
         Public Sub CommitBatch() Implements IRowWriter.OnEndPage
-            owner.ProgressWindow.__na8681e1addc28b345904a4d2(MessageText.cir(), 100)
+            owner.ProgressWindow.ShowStatusText(MessageText.cir(), 100)
             owner.ProgressWindow.SetMarqueeStyle(True)
             adapter.Update(data, MessageText.cis())
             If connection IsNot Nothing Then

@@ -366,7 +366,7 @@ Public Class DestinationSitePage
                 taskRunner.SetMarqueeStyle(True)
                 connectError = String.Empty
                 appError = String.Empty
-                Me.taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwh)
+                Me.taskRunner.ShowStatusText(MessageText.bwh)
                 If Not Me.remoteSite Is Nothing Then
                     ' The previous client is disposed before a new connection is built, so only
                     ' one site client is held at a time.
@@ -380,7 +380,7 @@ Public Class DestinationSitePage
                 ' The URL reported by the server replaces the stored URL. ConnectToSite also puts
                 ' this value in the Tag as the connected marker.
                 Me.settings.DestinationSite.URL = Me.remoteSite.__n35486bd99d56c30be7b46863
-                taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwi + remoteSite.__n35486bd99d56c30be7b46863 + MessageText.ekh)
+                taskRunner.ShowStatusText(MessageText.bwi + remoteSite.__n35486bd99d56c30be7b46863 + MessageText.ekh)
                 ' Without PF7lmZ the object is resolved from the entered address; otherwise it is
                 ' resolved from the saved target library URL.
                 If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
@@ -404,7 +404,7 @@ Public Class DestinationSitePage
                 End If
             ElseIf taskName = MessageText.bvn Then
                 taskRunner.SetMarqueeStyle(True)
-                Me.taskRunner.__na8681e1addc28b345904a4d2(MessageText.bwh)
+                Me.taskRunner.ShowStatusText(MessageText.bwh)
                 RefreshTargetObject()
 
             End If

@@ -45,12 +45,12 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>Shows a status line in the progress window.</summary>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String)
+        Public Sub ShowStatusText(ByVal statusText As String)
             OnProcessStatusUpdate(statusText)
         End Sub
 
         ''' <summary>Shows a status line and the percentage done.</summary>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percentageCompleted As Integer)
+        Public Sub ShowStatusText(ByVal statusText As String, ByVal percentageCompleted As Integer)
             OnProcessStatusUpdate(statusText, percentageCompleted)
         End Sub
 

@@ -547,7 +547,7 @@ Public Class FileBrowserForm
         imageKey = ""
         driveName = ""
 
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbv)
+        taskRunner.ShowStatusText(Strings2.dbv)
 
         ' Child nodes are added only when the node has none, so selecting a loaded node again
         ' refreshes the list without duplicating tree nodes. SelectNode has already removed the
@@ -649,7 +649,7 @@ Public Class FileBrowserForm
         Dim result As Long = 0
         addedCount = 0
         domainCount = 0
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbq)
+        taskRunner.ShowStatusText(Strings2.dbq)
         If parentNode.GetNodeCount(False) = 0 Then
             isEmpty = True
         End If
@@ -680,7 +680,7 @@ Public Class FileBrowserForm
                             addedCount += 1
 
                             ' Progress is added over total: the 3rd of 12 domains reports 25.
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
 
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), domainNode)
                         End If
@@ -716,7 +716,7 @@ Public Class FileBrowserForm
         Dim servers() As String = New String() {}
         addedCount = 0
         serverCount = 0
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbl)
+        taskRunner.ShowStatusText(Strings2.dbl)
 
         If parentNode.GetNodeCount(False) = 0 Then
             isEmpty = True
@@ -750,7 +750,7 @@ Public Class FileBrowserForm
                             serverNode.Nodes.Add(Nothing, Strings2.dbd, Strings2.cyy, Strings2.cyy)
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), serverNode)
                         End If
                         If Not IsNothing(targetList) Then
@@ -783,7 +783,7 @@ Public Class FileBrowserForm
         Dim shares() As String = New String() {}
         addedCount = 0
         shareCount = 0
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbd)
+        taskRunner.ShowStatusText(Strings2.dbd)
         If parentNode.GetNodeCount(False) = 0 Then
             isEmpty = True
         End If
@@ -817,7 +817,7 @@ Public Class FileBrowserForm
 
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), shareNode)
                         End If
                         If Not IsNothing(targetList) Then
@@ -907,7 +907,7 @@ Public Class FileBrowserForm
                                 ' Percentage of all entries at this level. With 30 folders and 70
                                 ' files, 25 processed reports 25. totalCount is at least 1
                                 ' whenever this runs.
-                                taskRunner.__na8681e1addc28b345904a4d2(Strings2.dam, CInt((processedCount / totalCount) * 100))
+                                taskRunner.ShowStatusText(Strings2.dam, CInt((processedCount / totalCount) * 100))
 
                                 LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), folderNode)
                             End If
@@ -957,7 +957,7 @@ Public Class FileBrowserForm
                                 AddFileIcon(extension, GetFileIcon(fileInfo.FullName))
                             End If
                             processedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dba, CInt((processedCount / totalCount) * 100))
+                            taskRunner.ShowStatusText(Strings2.dba, CInt((processedCount / totalCount) * 100))
 
                             item = targetList.Items.Add(fileInfo.Name, extension)
                             item.Tag = fileInfo.FullName
@@ -1022,7 +1022,7 @@ Public Class FileBrowserForm
     End Sub
     Private Sub LoadRemoteSites(ByVal parentNode As TreeNode)
         Dim found As Boolean = False
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.daq)
+        taskRunner.ShowStatusText(Strings2.daq)
         ' Children are cleared first, so a reload does not duplicate sites.
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
@@ -1054,7 +1054,7 @@ Public Class FileBrowserForm
         Dim found As Boolean = False
 
         taskRunner.__nf0af8cc65dc0498c2851cd99(True)
-        taskRunner.__na8681e1addc28b345904a4d2(Strings2.dam)
+        taskRunner.ShowStatusText(Strings2.dam)
 
         RemoteTree.Invoke(New ClearNodesDelegate(AddressOf parentNode.Nodes.Clear))
         Try
@@ -1372,11 +1372,11 @@ Public Class FileBrowserForm
             Case Strings2.czf
                 ClearGridRows()
             Case Strings2.czg
-                taskRunner.__na8681e1addc28b345904a4d2(Strings2.czh)
+                taskRunner.ShowStatusText(Strings2.czh)
                 ' AcceptChanges makes every pending add, edit and delete in the table permanent.
                 dataService.GetImportItems.GetContentTable().AcceptChanges()
             Case Strings2.czi
-                taskRunner.__na8681e1addc28b345904a4d2(Strings2.czj)
+                taskRunner.ShowStatusText(Strings2.czj)
                 ' RejectChanges undoes every change since the last accept, including rows deleted
                 ' by ClearGridRows.
                 dataService.GetImportItems.GetContentTable().RejectChanges()

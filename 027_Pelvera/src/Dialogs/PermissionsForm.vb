@@ -278,7 +278,7 @@ Public Class PermissionsForm
                 End Try
             Case Strings2.dng()
                 _TaskListAssignObj.SetMarqueeStyle(True)
-                _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.crq())
+                _TaskListAssignObj.ShowStatusText(Strings2.crq())
                 Dim SiteURL = e.nDYHUZ()(0).ToString()
                 Dim ListName = e.nDYHUZ()(1).ToString()
                 Try
@@ -332,7 +332,7 @@ Public Class PermissionsForm
                 End Try
             Case Strings2.dnj()
                 _TaskListAssignObj.SetMarqueeStyle(True)
-                _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.crq())
+                _TaskListAssignObj.ShowStatusText(Strings2.crq())
                 Dim SiteURL = e.nDYHUZ()(0).ToString()
                 Dim LibName = e.nDYHUZ()(1).ToString()
                 Try
@@ -395,7 +395,7 @@ Public Class PermissionsForm
                     Else
                         _Owners.Add(TaskListKeyValue.Key)
                     End If
-                    _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dna(), ((_index / _PercentageComplete) * 100))
+                    _TaskListAssignObj.ShowStatusText(Strings2.dna(), ((_index / _PercentageComplete) * 100))
                     ' On cancellation the loop stops, and the lists keep what was added so far.
                     If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
                         Exit For
@@ -433,7 +433,7 @@ Public Class PermissionsForm
                             _ExtraGroups.Add(TaskListKeyValue.Key)
                         End If
                     End If
-                    _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dmx(), ((_index / _PercentageComplete) * 100))
+                    _TaskListAssignObj.ShowStatusText(Strings2.dmx(), ((_index / _PercentageComplete) * 100))
                     If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
                         Exit For
                     End If
@@ -519,7 +519,7 @@ Public Class PermissionsForm
                             ' counted as processed. So 4 entries with 1 system entry top out at 75
                             ' percent. The counter is shared with the file pass, so 2 folders then
                             ' 3 files report 20, 40, 60, 80, 100.
-                            _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dmv(), CInt((processedItemCount / totalItemCount) * 100))
+                            _TaskListAssignObj.ShowStatusText(Strings2.dmv(), CInt((processedItemCount / totalItemCount) * 100))
                         End If
                         subfolder = Nothing
                     Catch ex As Exception
@@ -549,7 +549,7 @@ Public Class PermissionsForm
                             TaskListAssignFolderListItems(filePath)
                         End If
                         processedItemCount += 1
-                        _TaskListAssignObj.__na8681e1addc28b345904a4d2(Strings2.dmw(), CInt((processedItemCount / totalItemCount) * 100))
+                        _TaskListAssignObj.ShowStatusText(Strings2.dmw(), CInt((processedItemCount / totalItemCount) * 100))
                     End If
                 Catch ex As Exception
                     LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dbc(), ex.Message)

@@ -190,7 +190,7 @@ Public Class SharePointConnectForm
                         _otherNames.Add(entry.Key)
                     End If
 
-                    SummaryTask.__na8681e1addc28b345904a4d2(Strings2.dna(), CInt((processedCount / totalCount) * 100))
+                    SummaryTask.ShowStatusText(Strings2.dna(), CInt((processedCount / totalCount) * 100))
                     ' Cancellation is checked after the entry is stored and reported, so the entry
                     ' that sees the cancel is kept.
                     If SummaryTask.__n63503696df3665f66c9c53e2() Then
@@ -233,7 +233,7 @@ Public Class SharePointConnectForm
                     Else
                         _siteFileNames.Add(entry.Key)
                     End If
-                    SummaryTask.__na8681e1addc28b345904a4d2(Strings2.dmx(), CInt((processedCount / totalCount) * 100))
+                    SummaryTask.ShowStatusText(Strings2.dmx(), CInt((processedCount / totalCount) * 100))
                     If SummaryTask.__n63503696df3665f66c9c53e2() Then
                         Exit For
                     End If

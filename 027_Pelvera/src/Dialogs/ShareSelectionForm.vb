@@ -215,7 +215,7 @@ Public Class ShareSelectionForm
                             Me.ScanPath(folderPath, idunnoGod)
 
                             allItemToMigrate += 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dmv, (allItemToMigrate / totalItemToMigrate * 100))
+                            Me.ScanTask.ShowStatusText(Strings2.dmv, (allItemToMigrate / totalItemToMigrate * 100))
                         End If
                         childDirInfo = Nothing
                     Catch ex As Exception
@@ -245,7 +245,7 @@ Public Class ShareSelectionForm
                         End If
 
                         allItemToMigrate += 1
-                        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dmw, (allItemToMigrate / totalItemToMigrate * 100))
+                        Me.ScanTask.ShowStatusText(Strings2.dmw, (allItemToMigrate / totalItemToMigrate * 100))
                     End If
 
                 Catch ex As Exception
@@ -479,7 +479,7 @@ Public Class ShareSelectionForm
         Dim allDrives() As System.IO.DriveInfo
         Dim sFullPath As String = ""
         Dim sDriveType As String = ""
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbv)
+        Me.ScanTask.ShowStatusText(Strings2.dbv)
         ' blnLoad is True only for a node with no children yet. Together with bCancelLoading it
         ' stops a second expand or select from adding the same drives again.
         If node.GetNodeCount(False) = 0 Then
@@ -542,7 +542,7 @@ Public Class ShareSelectionForm
         Dim itemCount As Integer = 0
         Dim totalItemCount As Integer = 0
         Dim cNode As TreeNode
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbq)
+        Me.ScanTask.ShowStatusText(Strings2.dbq)
         If node.GetNodeCount(False) = 0 Then
             blnLoad = True
         End If
@@ -566,7 +566,7 @@ Public Class ShareSelectionForm
                             cNode.Nodes.Add(Nothing, Strings2.dbl, Strings2.cyy, Strings2.cyy)
                             itemCount += 1
                             ' "/" is floating division here, so the 3rd of 4 domains reports 75.
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, (itemCount / totalItemCount * 100))
+                            Me.ScanTask.ShowStatusText(Strings2.dbs & TextUtilities.FilterQuoter.Quotes(domainName) & Strings2.csv, (itemCount / totalItemCount * 100))
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
 
                         End If
@@ -593,7 +593,7 @@ Public Class ShareSelectionForm
         Dim intTotalItems As Integer = 0
         Dim cNode As TreeNode
 
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbl)
+        Me.ScanTask.ShowStatusText(Strings2.dbl)
         If node.GetNodeCount(False) = 0 Then
             blnLoad = True
         End If
@@ -619,7 +619,7 @@ Public Class ShareSelectionForm
                             cNode.Tag = ""
                             cNode.Nodes.Add(Nothing, Strings2.dbd, Strings2.cyy, Strings2.cyy)
                             intTotalItems = intTotalItems + 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(servername) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
+                            Me.ScanTask.ShowStatusText(Strings2.dbn & TextUtilities.FilterQuoter.Quotes(servername) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception
@@ -645,7 +645,7 @@ Public Class ShareSelectionForm
         Dim intTotalItems As Integer = 0
         Dim cNode As TreeNode
 
-        Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbd)
+        Me.ScanTask.ShowStatusText(Strings2.dbd)
         If node.GetNodeCount(False) = 0 Then
             blnLoad = True
         End If
@@ -671,7 +671,7 @@ Public Class ShareSelectionForm
                             cNode.Tag = String.Format(Strings2.dbf, node.Text, Sharename)
                             cNode.Nodes.Add(Nothing, Strings2.dbg, Strings2.cyy, Strings2.cyy)
                             intTotalItems = intTotalItems + 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(Sharename) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
+                            Me.ScanTask.ShowStatusText(Strings2.dbh & TextUtilities.FilterQuoter.Quotes(Sharename) & Strings2.csv, intTotalItems / intTotalServerItems * 100)
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
                         End If
                     Catch ex As Exception
@@ -744,7 +744,7 @@ Public Class ShareSelectionForm
                             ' expanded lazily.
                             cNode.Nodes.Add(childDirInfo.FullName, Strings2.day, Strings2.cyy, Strings2.cyy)
                             allItemtoMigrate += 1
-                            Me.ScanTask.__na8681e1addc28b345904a4d2(Strings2.dam, (allItemtoMigrate / totalItemToMigrate * 100))
+                            Me.ScanTask.ShowStatusText(Strings2.dam, (allItemtoMigrate / totalItemToMigrate * 100))
                             SourceTreeView.Invoke(New AddNodeDelegate(AddressOf node.Nodes.Add), New Object() {cNode})
 
                         End If

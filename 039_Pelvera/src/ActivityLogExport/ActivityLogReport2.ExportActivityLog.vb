@@ -281,7 +281,7 @@ Namespace ActivityLogExport
                 activityLogWriter.OnEndPage()
                 ' Progress reaches 100 only on the normal path. After an exception this is
                 ' skipped, but OnEnd in Finally still runs.
-                ProgressReporter.__na8681e1addc28b345904a4d2(activityLogWriter.ProcessText, 100)
+                ProgressReporter.ShowStatusText(activityLogWriter.ProcessText, 100)
 
             Catch ex As System.Exception
                 Call Logging.LogManager.GetLogger().WriteToLog(Strings2.hfp(), Strings2.hhw(), ex.Message)

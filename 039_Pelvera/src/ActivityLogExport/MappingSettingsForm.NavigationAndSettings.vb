@@ -38,7 +38,7 @@ Partial Public Class MappingSettingsForm
             Case Strings2.hza()
                 processStatusUpdater.SetMarqueeStyle(True)
                 LoadColumnLists()
-                processStatusUpdater.__na8681e1addc28b345904a4d2(Strings2.fye(), 100)
+                processStatusUpdater.ShowStatusText(Strings2.fye(), 100)
             Case Strings2.hzb()
                 ' The busy indicator is switched on here. The Finally below switches it off on
                 ' every exit path, including after a logged exception.
@@ -53,7 +53,7 @@ Partial Public Class MappingSettingsForm
                         Try
                         If String.Compare(childEntry.SchemaClassName, Strings2.Ы(), False) = 0 Then
                             groupNames.Add(childEntry.Name)
-                            processStatusUpdater.__na8681e1addc28b345904a4d2(Strings2.hzd(), 100)
+                            processStatusUpdater.ShowStatusText(Strings2.hzd(), 100)
                         End If
                         Finally
                             childEntry.Dispose()

@@ -119,7 +119,7 @@ Partial Public Class ActivityLogReport2
                                 lnStartIndex = lnStartIndex + 1
                                 ' VB "/" divides as Double, so 25 of 100 rows reports 25 rather
                                 ' than 0.
-                                ReportHost.__na8681e1addc28b345904a4d2(e.ProcessText, lnStartIndex / lnPageSize * 100)
+                                ReportHost.ShowStatusText(e.ProcessText, lnStartIndex / lnPageSize * 100)
                                 ' Cancelling leaves this page's row loop and clears bRunning, so
                                 ' the outer loop starts no further page.
                                 If ReportHost.__n63503696df3665f66c9c53e2() Then
@@ -150,7 +150,7 @@ Partial Public Class ActivityLogReport2
                         ' This layout has 12 values, not 11, and leads with the ы() column.
                         e.AddRow(New Object() {IIf(Reader(ы()) Is DBNull.Value, "", Reader(ы())), IIf(Reader(Е()) Is DBNull.Value, "", Reader(Е())), IIf(Reader(grp()) Is DBNull.Value, "", Reader(grp())), IIf(Reader(grq()) Is DBNull.Value, "", Reader(grq())), IIf(Reader(ы()) Is DBNull.Value, "", Reader(ы())), IIf(Reader(grr()) Is DBNull.Value, "", Reader(grr())), IIf(Reader(grs()) Is DBNull.Value, "", Reader(grs())), IIf(Reader(gsc()) Is DBNull.Value, fhx(), Reader(gsc())), IIf(Reader(gsd()) Is DBNull.Value, "", Reader(gsd())), IIf(Reader(fap()) Is DBNull.Value, "", Reader(fap())), IIf(Reader(fat()) Is DBNull.Value, "", Reader(fat())), IIf(Reader(gpi()) Is DBNull.Value, "", Reader(gpi()))}, False, False, False)
                         lnStartIndex = lnStartIndex + 1
-                        ReportHost.__na8681e1addc28b345904a4d2(e.ProcessText, lnStartIndex / lnPageSize * 100)
+                        ReportHost.ShowStatusText(e.ProcessText, lnStartIndex / lnPageSize * 100)
                         If ReportHost.__n63503696df3665f66c9c53e2() Then
                             Exit While
                         End If
@@ -162,7 +162,7 @@ Partial Public Class ActivityLogReport2
             End If
             ' Progress is set to 100 whether the loop finished, was cancelled or stopped on an
             ' error.
-            ReportHost.__na8681e1addc28b345904a4d2(grk(), 100)
+            ReportHost.ShowStatusText(grk(), 100)
         Catch ex As Exception
             LogService.GetErrorLogWriter().WriteToLog(grn(), gsw(), New Object() {gse(), ex.Message})
         Finally
@@ -256,7 +256,7 @@ Partial Public Class ActivityLogReport2
                             End If
                             e.AddRow(New Object() {IIf(Reader(Е()) Is DBNull.Value, "", Reader(Е())), IIf(Reader(grp()) Is DBNull.Value, "", Reader(grp())), IIf(Reader(grq()) Is DBNull.Value, "", Reader(grq())), IIf(Reader(ы()) Is DBNull.Value, "", Reader(ы())), IIf(Reader(grr()) Is DBNull.Value, "", Reader(grr())), IIf(Reader(grs()) Is DBNull.Value, "", Reader(grs())), IIf(Reader(gsc()) Is DBNull.Value, fhx(), Reader(gsc())), IIf(Reader(gsd()) Is DBNull.Value, "", Reader(gsd())), IIf(Reader(fap()) Is DBNull.Value, "", Reader(fap())), IIf(Reader(fat()) Is DBNull.Value, "", Reader(fat())), IIf(Reader(gpi()) Is DBNull.Value, "", Reader(gpi()))}, False, False, False)
                             lnStartIndex = lnStartIndex + 1
-                            ReportHost.__na8681e1addc28b345904a4d2(e.ProcessText, lnStartIndex / lnPageSize * 100)
+                            ReportHost.ShowStatusText(e.ProcessText, lnStartIndex / lnPageSize * 100)
                             If ReportHost.__n63503696df3665f66c9c53e2() Then
                                 bRunning = False
                                 Exit While
@@ -277,7 +277,7 @@ Partial Public Class ActivityLogReport2
                 ' filtered report.
                 e.AddRow(New Object() {gsk()}, False, False, False) ' if no record found set default text in values
             End If
-            ReportHost.__na8681e1addc28b345904a4d2(gsl(), 100)
+            ReportHost.ShowStatusText(gsl(), 100)
         Catch ex As Exception
             LogService.GetErrorLogWriter().WriteToLog(grn(), gsj(), New Object() {gse(), ex.Message})
         Finally

@@ -172,7 +172,7 @@ Partial Public Class ActivityLogReport2
                                 ' single-pass branch, so a change must be made in both.
                                 progress.AddRow(New Object() {IIf(_Reader.Item(ReportStrings.Е()) Is DBNull.Value, "", _Reader.Item(ReportStrings.Е())), IIf(_Reader.Item(ReportStrings.grp()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grp())), IIf(_Reader.Item(ReportStrings.grq()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grq())), IIf(_Reader.Item(ReportStrings.ы()) Is DBNull.Value, "", _Reader.Item(ReportStrings.ы())), IIf(_Reader.Item(ReportStrings.grr()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grr())), IIf(_Reader.Item(ReportStrings.grs()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grs())), IIf(_Reader.Item(ReportStrings.gsc()) Is DBNull.Value, ReportStrings.fhx(), _Reader.Item(ReportStrings.gsc())), IIf(_Reader.Item(ReportStrings.gsd()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gsd())), blueValue, IIf(_Reader.Item(ReportStrings.fap()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fap())), IIf(_Reader.Item(ReportStrings.fat()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fat())), IIf(_Reader.Item(ReportStrings.gpi()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gpi()))}, False, False, False)
                                 i = i + 1
-                                ReportHost.__na8681e1addc28b345904a4d2(progress.ProcessText, CInt(i / j * 100))
+                                ReportHost.ShowStatusText(progress.ProcessText, CInt(i / j * 100))
                                 If ReportHost.__n63503696df3665f66c9c53e2() Then
                                     Exit While
                                 End If
@@ -217,7 +217,7 @@ Partial Public Class ActivityLogReport2
                         ' The last flag is True only when the gto column parsed to -5.
                         progress.AddRow(New Object() {IIf(_Reader.Item(ReportStrings.ы()) Is DBNull.Value, "", _Reader.Item(ReportStrings.ы())), IIf(_Reader.Item(ReportStrings.Е()) Is DBNull.Value, "", _Reader.Item(ReportStrings.Е())), IIf(_Reader.Item(ReportStrings.grp()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grp())), IIf(_Reader.Item(ReportStrings.grq()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grq())), IIf(_Reader.Item(ReportStrings.ы()) Is DBNull.Value, "", _Reader.Item(ReportStrings.ы())), IIf(_Reader.Item(ReportStrings.grr()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grr())), IIf(_Reader.Item(ReportStrings.grs()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grs())), IIf(_Reader.Item(ReportStrings.gsc()) Is DBNull.Value, ReportStrings.fhx(), _Reader.Item(ReportStrings.gsc())), IIf(_Reader.Item(ReportStrings.gsd()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gsd())), blueValue, IIf(_Reader.Item(ReportStrings.fap()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fap())), IIf(_Reader.Item(ReportStrings.fat()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fat())), IIf(_Reader.Item(ReportStrings.gpi()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gpi()))}, False, False, translationflag = -5)
                         i = i + 1
-                        ReportHost.__na8681e1addc28b345904a4d2(progress.ProcessText, CInt(i / j * 100))
+                        ReportHost.ShowStatusText(progress.ProcessText, CInt(i / j * 100))
                         If ReportHost.__n63503696df3665f66c9c53e2() Then
                             Exit Do
                         End If
@@ -229,7 +229,7 @@ Partial Public Class ActivityLogReport2
                 progress.AddRow(New Object() {"", ReportStrings.gtp()}, False, False, False)
             End If
             ' Progress is forced to 100 even after a cancel or a failed page.
-            ReportHost.__na8681e1addc28b345904a4d2(progress.ProcessText, 100)
+            ReportHost.ShowStatusText(progress.ProcessText, 100)
             progress.OnEnd()
 
         Catch ex As Exception

@@ -17,7 +17,7 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>The status text and percentage (MetadataForm: OnProcessStatusUpdate).</summary>
-        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percent As Integer)
+        Public Sub ShowStatusText(ByVal statusText As String, ByVal percent As Integer)
             UpdateStatus(statusText, percent)
         End Sub
 

@@ -205,7 +205,7 @@ Partial Public Class MetadataBrowserForm
             AppHost.GridHelper.SuspendGridPainting(MetadataDataGridView)
 
             If HasTotalRowCount Then
-                processStatusUpdater.__na8681e1addc28b345904a4d2(ExportWizard.Strings2.feq(), 0)
+                processStatusUpdater.ShowStatusText(ExportWizard.Strings2.feq(), 0)
                 TotalRowCount = Source.GetTotalRowCount()
             End If
             processStatusUpdater.__nf0af8cc65dc0498c2851cd99(True)
@@ -333,13 +333,13 @@ Partial Public Class MetadataBrowserForm
 
                 ' Percent of rows added. For example, row 250 of 1000 gives 25; CInt rounds halves
                 ' to even, so 12.5 gives 12.
-                processStatusUpdater.__na8681e1addc28b345904a4d2(ExportWizard.Strings2.fez(), CInt(i / rowNo * 100))
+                processStatusUpdater.ShowStatusText(ExportWizard.Strings2.fez(), CInt(i / rowNo * 100))
             Next
         Catch ex As Exception
             Logging.LogManager.GetLogger().WriteToLog(ExportWizard.Strings2.ffa(), ExportWizard.Strings2.ejl(), ex.Message)
         Finally
             ' Reported on every exit, including errors and cancel.
-            processStatusUpdater.__na8681e1addc28b345904a4d2(ExportWizard.Strings2.fez(), 100)
+            processStatusUpdater.ShowStatusText(ExportWizard.Strings2.fez(), 100)
             ' Summary mode hides the paging buttons, so their state and the status line are left
             ' unset.
             If Not summaryModeValue Then

@@ -48,12 +48,12 @@ Partial Public Class ReferenceSettingsDialog
 
     Private Sub Notifier_BusyState(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles Notifier.BusyState
 
-        Me.Notifier.__na8681e1addc28b345904a4d2(ResourceStrings.cyy())
+        Me.Notifier.ShowStatusText(ResourceStrings.cyy())
         Dim selectedCommandName As String = e.jpY74()
         If selectedCommandName = ResourceStrings.cyn() Then
             Me.LoadListFields(Me.UrlTextBox.Text.Trim())
         ElseIf selectedCommandName = ResourceStrings.dja() Then
-            Me.Notifier.__na8681e1addc28b345904a4d2(ResourceStrings.bls())
+            Me.Notifier.ShowStatusText(ResourceStrings.bls())
             Me.Notifier.SetMarqueeStyle(True)
             Me.isValidMetadata = Me.settings.Lookup.IsValidMetadataTable(Me.settings.BatchOptions.BatchFileName, Me.settings.BatchOptions.BatchSheetName, Me.metadataStatus)
         End If

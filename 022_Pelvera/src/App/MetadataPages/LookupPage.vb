@@ -557,7 +557,7 @@ Partial Public Class LookupPage
             lookupSucceeded = False
             lastError = String.Empty
             Try
-                taskRunner.__na8681e1addc28b345904a4d2(MessageText.bli())
+                taskRunner.ShowStatusText(MessageText.bli())
                 taskRunner.SetMarqueeStyle(True)
                 lookupSucceeded = taskSettings.Lookup.ReadList(FilePathBox.Text.ToLower(), SheetBox.Text.ToString(), rowCount)
             Catch ex As Exception

@@ -329,7 +329,7 @@ Public Class TemplateSelectionPage
             Case UiStrings.bhv()
 
                 Try
-                    _taskRunner.__na8681e1addc28b345904a4d2(UiStrings.bhw())
+                    _taskRunner.ShowStatusText(UiStrings.bhw())
                     ' This call is made with True here and with False in Finally, so the pair
                     ' stays balanced when listing fails.
                     _taskRunner.SetMarqueeStyle(True)
@@ -416,7 +416,7 @@ Public Class TemplateSelectionPage
             Case UiStrings.bid()
 
                 Try
-                    _taskRunner.__na8681e1addc28b345904a4d2(UiStrings.bhw())
+                    _taskRunner.ShowStatusText(UiStrings.bhw())
                     _taskRunner.SetMarqueeStyle(True)
 
                     ' Each list starts with the UiStrings.bie() placeholder, so index 0 means no

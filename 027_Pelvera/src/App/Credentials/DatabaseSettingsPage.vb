@@ -196,7 +196,7 @@ Partial Friend Class DatabaseSettingsPage
             Me.errorMessage = String.Empty
             Me.warningMessage = String.Empty
 
-            Me.connectionTask.__na8681e1addc28b345904a4d2(Global.App.Wizard.Strings2.cuz())
+            Me.connectionTask.ShowStatusText(Global.App.Wizard.Strings2.cuz())
 
 
             ' Disposes the previous connection so only one is held.

@@ -47,7 +47,7 @@ Partial Public Class WebServiceVerifyForm
         Try
             Try
                 mVerificationTask.SetMarqueeStyle(True)
-                mVerificationTask.__na8681e1addc28b345904a4d2(ResourceStrings.bfr())
+                mVerificationTask.ShowStatusText(ResourceStrings.bfr())
                 ev = New SiteClient(mCredential, ContextFactory.zy())
                 ey = ev.ConnectToWeb(mWebServiceUrl, "")
 
