@@ -30,7 +30,7 @@ Public Interface ISupportCustomization
     Inherits IWizardViewTransition
 End Interface
 
-Public Interface __nd37c6febecba7c9bded4ecf5
+Public Interface IWizardPageView
     Inherits IWizardPage
 End Interface
 

@@ -4,7 +4,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Namespace ScheduleTaskUi
 Public Class DestinationSitePage
     Inherits WizardViews.WizardPageBase
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
 #Region " Variable Declaration "
 

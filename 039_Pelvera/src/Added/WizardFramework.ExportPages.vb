@@ -19,7 +19,7 @@ Namespace WizardFramework
         Inherits IWizardViewTransition
     End Interface
 
-    Public Interface __nd37c6febecba7c9bded4ecf5
+    Public Interface IWizardPageView
         Inherits IWizardViewTransition
     End Interface
 

@@ -1,7 +1,7 @@
 Namespace ExportTemplateWizard
 Public Partial Class MetadataMigrationPage
     Inherits WizardViews.WizardPageBase
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
     Public Sub New(ByVal viewName As String, ByVal taskSetting As Pelvera.XPlica.Exporting.Model.TaskSettings)
         MyBase.New(viewName)
@@ -28,7 +28,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
@@ -40,7 +40,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' VB string equality treats Nothing as equal to String.Empty, so a null NextViewName
             ' also counts as the last view and enables Finish.
@@ -54,7 +54,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             ' A null PreviousViewName compares equal to String.Empty here too, so Back is offered
             ' only when a real name is set.
@@ -68,7 +68,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return Not (Me.Navigator.NextViewName = String.Empty)
         End Get
@@ -80,7 +80,7 @@ Public Partial Class MetadataMigrationPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             ' Going back never runs Validate, so the user can leave this page with unsaved or
             ' unchecked choices.

@@ -1,6 +1,6 @@
 Namespace ExportWizard
     Partial Public Class AuthenticationSchedulePage
-        Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+        Implements WizardViews.IWizardPageView
 
         Public Sub New(ByVal viewName As String, ByVal settings As Pelvera.XPlica.Exporting.Model.TaskSettings)
             MyBase.New(viewName)
@@ -18,32 +18,32 @@ Namespace ExportWizard
             InitializeComponent()
         End Sub
 
-        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
             Get
                 Return True
             End Get
         End Property
 
-        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
             Get
                 ' This is the last page when the navigator has no next view.
                 Return Navigator.NextViewName = String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
             Get
                 Return Not (Navigator.PreviousViewName = String.Empty)
             End Get
         End Property
 
-        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
             Get
                 Return Not (Navigator.NextViewName = String.Empty)
             End Get
         End Property
 
-        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
             Get
                 Return False
             End Get
@@ -516,12 +516,12 @@ Namespace ExportWizard
 #End Region
 
 
-        Public Overrides Sub Initialize() Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Initialize
+        Public Overrides Sub Initialize() Implements WizardViews.IWizardPageView.Initialize
             MyBase.Initialize()
             currentTask = CType(Navigator, ActivityLogExport.IExportTaskHost).TaskSettings
         End Sub
 
-        Public Overrides Sub Load() Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Load
+        Public Overrides Sub Load() Implements WizardViews.IWizardPageView.Load
             ' handle the display and load logic here
             MyBase.Load()
             ' The combos must be filled before PopulateFromTask, because LoadCredentials selects
@@ -530,11 +530,11 @@ Namespace ExportWizard
             Me.PopulateFromTask()
         End Sub
 
-        Public Overrides Function Validate() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Validate
+        Public Overrides Function Validate() As Boolean Implements WizardViews.IWizardPageView.Validate
             Return Me.ValidatePage()
         End Function
 
-        Public Overrides Sub Save() Implements WizardViews.__nd37c6febecba7c9bded4ecf5.Save
+        Public Overrides Sub Save() Implements WizardViews.IWizardPageView.Save
             ' Page values are copied into the task before the base save runs.
             Me.StoreSettings()
             MyBase.Save()

@@ -2,7 +2,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.XPlica.Exporting.Model
 Namespace ExportWizard
 Partial Friend Class CredentialsPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
     Private siteSettings As TaskSettings
     Private sourceProvider As StsProvider = StsProvider.SharePoint
     Private destinationProvider As StsProvider = StsProvider.SharePoint
@@ -13,27 +13,27 @@ Partial Friend Class CredentialsPage
         Me.siteSettings = taskSettings
         Me.InitializeComponent()
     End Sub
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             Return Not Navigator.PreviousViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return Not Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get

@@ -3,7 +3,7 @@ Imports Pelvera.XPlica.Exporting.Model
 Namespace ExportWizard
 Partial Public Class ExportVersionPage
     Inherits WizardViews.WizardPageBase
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
     Private startVersion As __n9571a7e38acef1757c493517.VersionLabelValue
     Private endVersion As __n9571a7e38acef1757c493517.VersionLabelValue
@@ -18,26 +18,26 @@ Partial Public Class ExportVersionPage
         InitializeComponent()
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, where no next view exists.
             Return (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             Return (Navigator.PreviousViewName <> String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return (Navigator.NextViewName <> String.Empty)
         End Get
@@ -46,7 +46,7 @@ Partial Public Class ExportVersionPage
     ''' <summary>
     ''' Going back skips Validate, so invalid input never blocks the Back button.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get

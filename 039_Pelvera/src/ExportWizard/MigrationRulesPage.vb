@@ -5,7 +5,7 @@ Imports Pelvera.XPlica
 Namespace ExportWizard
 Public Partial Class MigrationRulesPage
     Inherits WizardViews.WizardPageBase
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
 
     ''' <summary>
@@ -38,12 +38,12 @@ Public Partial Class MigrationRulesPage
     End Sub
 
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' The VB string = operator treats Nothing as equal to an empty string. A missing next
             ' view name therefore also makes this the last page and enables Finish.
@@ -51,17 +51,17 @@ Public Partial Class MigrationRulesPage
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             Return Not (Navigator.PreviousViewName = String.Empty)
         End Get
     End Property
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return Not (Navigator.NextViewName = String.Empty)
         End Get
     End Property
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get

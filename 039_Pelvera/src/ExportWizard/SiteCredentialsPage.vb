@@ -3,7 +3,7 @@ Imports Pelvera.XPlica.Exporting.Model
 
 Namespace ExportWizard
 Friend Class SiteCredentialsPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
     ''' <summary>
     ''' The settings are kept by reference. Save writes straight into this object.
@@ -20,7 +20,7 @@ Friend Class SiteCredentialsPage
 
     End Sub
 
-    Public ReadOnly Property SupportsBack As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             ' Navigation is driven by the navigator's view names. An empty name means there is no
             ' page in that direction.
@@ -28,26 +28,26 @@ Friend Class SiteCredentialsPage
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, when there is no next view.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get

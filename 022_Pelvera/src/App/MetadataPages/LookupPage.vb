@@ -4,7 +4,7 @@ Imports Pelvera.SharePoint.Remoting
 Imports System.IO
 Namespace App.MetadataPages
 Partial Public Class LookupPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
 #Region "Declarations"
     Private lookup As LookUpInfo

@@ -8,7 +8,7 @@ Namespace App.MetadataPages
 ''' stores them in the task settings' Lookup.
 ''' </summary>
 Public Class TemplateSelectionPage
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
     Private _templateItems As New List(Of String)
     Private _folderItems As New List(Of String)
@@ -34,7 +34,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'Retrieves the Cancel flag
     '</summary>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
@@ -44,7 +44,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property returns a flag that determines whether the Finish button should be enabled or disabled. If set to True, the Finish button is enabled.
     '</summary>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, where the navigator reports no next view.
             Dim NextView As String = Navigator.NextViewName
@@ -58,7 +58,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property can be used to prevent moving to the previous view. When set to True, the Back button is enabled.
     '</summary>
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPageView.SupportsBack
         Get
             ' Back is offered only when the navigator reports a previous view.
             Dim PrevView As String = Navigator.PreviousViewName
@@ -72,7 +72,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property can be used to prevent moving to the next view.
     '</summary>
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPageView.SupportsNext
         Get
             Dim NextView As String = Navigator.NextViewName
             If (NextView = String.Empty) Then
@@ -85,7 +85,7 @@ Public Class TemplateSelectionPage
     '<summary>
     'This readonly property can be used to enable validation when the view is navigated back.
     '</summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get

@@ -3,7 +3,7 @@ Imports App.Export.Forms.ReportStrings
 
 Namespace App.Export.Forms
 Partial Friend Class ExportOptionsPage3
-    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.IWizardPageView
 
 #Region "Fields"
     Private currentTaskSettings As TaskSettings
@@ -64,7 +64,7 @@ Partial Friend Class ExportOptionsPage3
     ''' <summary>
     ''' Allow Validation on Back also for this task
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get

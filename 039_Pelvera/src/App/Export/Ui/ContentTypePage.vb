@@ -9,7 +9,7 @@ Imports vORP7Z
 
 Namespace App.Export.Ui
 Friend Class ContentTypePage
-    Implements WizardFramework.__nd37c6febecba7c9bded4ecf5
+    Implements WizardFramework.IWizardPageView
     Private taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
     Private metadata As MetadataSettings
     Private lookup As GdtO3pejFw
@@ -19,28 +19,28 @@ Friend Class ContentTypePage
         InitializeComponent()
         InitializeContentPane()
     End Sub
-    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardFramework.IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
-    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardFramework.IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only when there is no next view name.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsBack() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardFramework.IWizardPageView.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsNext() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardFramework.IWizardPageView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardFramework.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardFramework.IWizardPageView.ValidateOnBack
         Get
             Return False
         End Get

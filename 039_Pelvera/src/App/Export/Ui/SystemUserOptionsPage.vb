@@ -3,7 +3,7 @@ Imports Pelvera.XPlica
 
 Namespace App.Export.Ui
 Friend Class SystemUserOptionsPage
-    Implements __nd37c6febecba7c9bded4ecf5
+    Implements IWizardPageView
 
     ''' <summary>
     ''' Assigned in Load. If Save runs before Load, metadata is Nothing, the exception is logged and
@@ -25,32 +25,32 @@ Friend Class SystemUserOptionsPage
         PopulateOptionCombos()
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements IWizardPageView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements IWizardPageView.SupportsFinish
         Get
             ' Finish is offered only on the last page, when no next view is named.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements IWizardPageView.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements __nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements IWizardPageView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements __nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements IWizardPageView.ValidateOnBack
         Get
             ' Going back skips Validate, so incomplete choices do not block the Back button.
             Return False
