@@ -140,7 +140,7 @@ Namespace ActivityReports
                 alDr.Read()
             End If
 
-            Dim ctview As __na3baa5369d1786105fedee4c.ContentTreeForm = CType(Me.ReportConfig, __na3baa5369d1786105fedee4c.ContentTreeForm)
+            Dim ctview As ReportPages.ContentTreeForm = CType(Me.ReportConfig, ReportPages.ContentTreeForm)
             Dim tv As ExportControls.ContentTree = CType(ctview.ContentTreeView, ExportControls.ContentTree)
 
             Dim cntr As Long = 0

@@ -199,7 +199,7 @@ Partial Public Class ActivityLogReport
     ''' </summary>
     Private Sub UpdateColumnSorting(ByVal sender As [Object], ByVal e As EventArgs)
         Try
-            Dim grid As DataGridView = DirectCast(DirectCast(mailBox1, __na3baa5369d1786105fedee4c.ContentTreeForm).ContentView, DataGridView)
+            Dim grid As DataGridView = DirectCast(DirectCast(mailBox1, ReportPages.ContentTreeForm).ContentView, DataGridView)
             Dim sortByName As Boolean = summarySortComboBox.SelectedIndex = 0
             ' Before any columns exist the named columns cannot be found, so the grid is left
             ' alone.
@@ -225,7 +225,7 @@ Partial Public Class ActivityLogReport
     ''' </summary>
     Private Sub UpdateColumnSortingSimple(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim grid As DataGridView = DirectCast(DirectCast(mailBox1, __na3baa5369d1786105fedee4c.ContentTreeForm).ContentView, DataGridView)
+            Dim grid As DataGridView = DirectCast(DirectCast(mailBox1, ReportPages.ContentTreeForm).ContentView, DataGridView)
             Dim sortByName As Boolean = summarySortComboBox.SelectedIndex = 0
             If sortByName Then
                 grid.Columns(ReportStrings.cwm).Visible = False
@@ -246,7 +246,7 @@ Partial Public Class ActivityLogReport
     ''' </summary>
     Private Sub UpdateSecondaryColumnSorting(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim grid As DataGridView = DirectCast(DirectCast(spTreeView1, __na3baa5369d1786105fedee4c.ContentTreeForm).ContentView, DataGridView)
+            Dim grid As DataGridView = DirectCast(DirectCast(spTreeView1, ReportPages.ContentTreeForm).ContentView, DataGridView)
             Dim sortByName As Boolean = detailSortComboBox.SelectedIndex = 0
             If grid.Columns.Count > 0 Then
                 If sortByName And grid.Columns.Count > 0 Then
@@ -268,7 +268,7 @@ Partial Public Class ActivityLogReport
     ''' Exports the spTreeView1 grid, honouring the header and open-after-export options.
     ''' </summary>
     Private Sub StartGridExport(ByVal sender As Object, ByVal e As EventArgs)
-        Dim exporter As New GridExporter(Me, DirectCast(DirectCast(spTreeView1, __na3baa5369d1786105fedee4c.ContentTreeForm).ContentView, DataGridView), ReportStrings.cwl)
+        Dim exporter As New GridExporter(Me, DirectCast(DirectCast(spTreeView1, ReportPages.ContentTreeForm).ContentView, DataGridView), ReportStrings.cwl)
         ExportGridView(exporter, includeHeaderCheckBox.Checked, openAfterExportCheckBox.Checked)
     End Sub
 
@@ -318,10 +318,10 @@ Partial Public Class ActivityLogReport
         ' settings pass. Otherwise the flat grid is filled.
         If File.Exists(logFile) AndAlso HasExportableSettings() Then
 
-            Dim exporter As New GridExporter(Me, DirectCast(DirectCast(mailBox1, __na3baa5369d1786105fedee4c.ContentTreeForm).ContentTreeView, ExportControls.ContentTree), ReportStrings.cwg, True)
+            Dim exporter As New GridExporter(Me, DirectCast(DirectCast(mailBox1, ReportPages.ContentTreeForm).ContentTreeView, ExportControls.ContentTree), ReportStrings.cwg, True)
             ShowActivitySummary(exporter, includeFoldersCheckBox.Checked, includeItemsCheckBox.Checked, includeListsCheckBox.Checked, includeSitesCheckBox.Checked)
         Else
-            Dim exporter As New GridExporter(Me, DirectCast(DirectCast(mailBox1, __na3baa5369d1786105fedee4c.ContentTreeForm).ContentView, DataGridView), ReportStrings.cwg)
+            Dim exporter As New GridExporter(Me, DirectCast(DirectCast(mailBox1, ReportPages.ContentTreeForm).ContentView, DataGridView), ReportStrings.cwg)
             FillReportRows(exporter, includeFoldersCheckBox.Checked, includeItemsCheckBox.Checked, includeListsCheckBox.Checked, includeSitesCheckBox.Checked)
         End If
     End Sub

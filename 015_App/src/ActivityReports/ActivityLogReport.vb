@@ -32,11 +32,11 @@ Namespace ActivityReports
 
         Dim taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
-        Private summaryPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
+        Private summaryPage As ReportPages.__neca58f4f5e79f521473f012b
         Private summaryGrid As System.Windows.Forms.DataGridView
-        Private settingsPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
+        Private settingsPage As ReportPages.__neca58f4f5e79f521473f012b
         Private contentGrid As System.Windows.Forms.DataGridView
-        Private activityLogPage As __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a
+        Private activityLogPage As ReportPages.__n271d0838e750648650d2934a
         Private activityLogTree As ExportControls.ContentTree
         Private activityTipBrowser As System.Windows.Forms.WebBrowser
         Private activityTipButton As System.Windows.Forms.ToolStripButton
@@ -47,14 +47,14 @@ Namespace ActivityReports
         Private activitySuccessButton As System.Windows.Forms.ToolStripButton
         Private activityGroupByLabel As System.Windows.Forms.ToolStripLabel
 
-        Private errorSummaryPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
-        Private exportPage As __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a
+        Private errorSummaryPage As ReportPages.__neca58f4f5e79f521473f012b
+        Private exportPage As ReportPages.__n271d0838e750648650d2934a
         Private exportStatusStrip As System.Windows.Forms.ToolStrip
         Private exportTipBrowser As System.Windows.Forms.WebBrowser
         Private exportTipButton As System.Windows.Forms.ToolStripButton
 
-        Private fileSummaryPage As __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b
-        Private catalogPage As __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a
+        Private fileSummaryPage As ReportPages.__neca58f4f5e79f521473f012b
+        Private catalogPage As ReportPages.__n271d0838e750648650d2934a
         Private catalogTipBrowser As System.Windows.Forms.WebBrowser
         Private catalogTipButton As System.Windows.Forms.ToolStripButton
         Private catalogGroupByLabel As System.Windows.Forms.ToolStripLabel
@@ -64,8 +64,8 @@ Namespace ActivityReports
         Private catalogSuccessButton As System.Windows.Forms.ToolStripButton
         Private catalogIgnoredButton As System.Windows.Forms.ToolStripButton
 
-        Dim reportPage As __na3baa5369d1786105fedee4c.BrowserPage
-        Dim finishPage As __na3baa5369d1786105fedee4c.BrowserPage
+        Dim reportPage As ReportPages.BrowserPage
+        Dim finishPage As ReportPages.BrowserPage
 
         Public Sub New(ByVal newTaskName As String, ByVal newTaskType As String, ByVal logPath As String)
             TaskName = newTaskName
@@ -76,16 +76,16 @@ Namespace ActivityReports
             ' come back as Nothing.
             taskSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & ReportStrings.cur())
 
-            __n2f3b1440e35d6d6775d29dee = New System.Collections.Generic.List(Of __na3baa5369d1786105fedee4c.ContentTreeForm)()
+            __n2f3b1440e35d6d6775d29dee = New System.Collections.Generic.List(Of ReportPages.ContentTreeForm)()
 
-            summaryPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crx())
+            summaryPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.crx())
             summaryPage.Description = ReportStrings.dfb()
             summaryPage.BannerText = ReportStrings.dfc()
             summaryGrid = CType(summaryPage.ContentView, System.Windows.Forms.DataGridView)
             AddHandler summaryGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
             AddHandler summaryGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
-            settingsPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crv())
+            settingsPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.crv())
             settingsPage.Description = ReportStrings.dfd()
             settingsPage.BannerText = ReportStrings.dfe()
             settingsPage.FooterText = ReportStrings.dff()
@@ -93,7 +93,7 @@ Namespace ActivityReports
             AddHandler contentGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
             AddHandler contentGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
-            activityLogPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.crt())
+            activityLogPage = New ReportPages.__n271d0838e750648650d2934a(ReportStrings.crt())
             activityLogPage.Description = ReportStrings.dfg()
             activityLogPage.BannerText = ReportStrings.dfh()
             ' contentGrid is reassigned here, so it no longer refers to the settings grid. The
@@ -132,23 +132,23 @@ Namespace ActivityReports
             AddHandler activitySuccessButton.CheckedChanged, New System.EventHandler(AddressOf Me.ExportCurrentView)
             activityGroupByLabel = activityLogPage.GroupByControl
 
-            errorSummaryPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crh())
+            errorSummaryPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.crh())
             errorSummaryPage.Description = ReportStrings.dfi()
             errorSummaryPage.BannerText = ReportStrings.dfj()
 
-            exportPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.cum())
+            exportPage = New ReportPages.__n271d0838e750648650d2934a(ReportStrings.cum())
             exportPage.Description = ReportStrings.dfk()
             exportPage.BannerText = ReportStrings.dfl()
             exportStatusStrip = exportPage.StatusControl
             exportTipBrowser = exportPage.ResolutionTipBrowserControl
             exportTipButton = exportPage.ShowResolutionTipControl
 
-            fileSummaryPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.cul())
+            fileSummaryPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.cul())
             fileSummaryPage.Description = ReportStrings.dfm()
             fileSummaryPage.BannerText = ReportStrings.dfn()
             fileSummaryPage.FooterText = ReportStrings.dff()
 
-            catalogPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.crr())
+            catalogPage = New ReportPages.__n271d0838e750648650d2934a(ReportStrings.crr())
             catalogPage.Description = ReportStrings.dfo()
             catalogPage.BannerText = ReportStrings.dfp()
             catalogTipBrowser = catalogPage.ResolutionTipBrowserControl
@@ -169,12 +169,12 @@ Namespace ActivityReports
             catalogIgnoredButton = catalogPage.IgnoredControl
             AddHandler catalogIgnoredButton.CheckedChanged, New System.EventHandler(AddressOf Me.StartGridExport)
 
-            reportPage = New __na3baa5369d1786105fedee4c.BrowserPage(ReportStrings.cup())
+            reportPage = New ReportPages.BrowserPage(ReportStrings.cup())
             reportPage.Description = ReportStrings.dfq()
             ' Every navigation in the report browser raises this handler before it happens.
             AddHandler CType(reportPage.ContentView, System.Windows.Forms.WebBrowser).Navigating, New System.Windows.Forms.WebBrowserNavigatingEventHandler(AddressOf Me.ReportBrowser_Navigating)
 
-            finishPage = New __na3baa5369d1786105fedee4c.BrowserPage(ReportStrings.cun())
+            finishPage = New ReportPages.BrowserPage(ReportStrings.cun())
             ' The finish page has no description text.
             finishPage.Description = ""
 

@@ -38,7 +38,7 @@ Namespace ActivityReports
         End Property
 
         ''' <summary>The report's browser page.</summary>
-        Private ReadOnly Property HostView As __na3baa5369d1786105fedee4c.BrowserPage
+        Private ReadOnly Property HostView As ReportPages.BrowserPage
             Get
                 Return reportPage
             End Get
@@ -167,37 +167,37 @@ Namespace ActivityReports
 
     Partial Public Class ActivityLogReport
         ' The pages under the names of the other version's Load (ActivityLogReport.ViewLoading.vb:26-58).
-        Private ReadOnly Property activityView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property activityView As ReportPages.ContentTreeForm
             Get
                 Return summaryPage
             End Get
         End Property
-        Private ReadOnly Property userView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property userView As ReportPages.ContentTreeForm
             Get
                 Return settingsPage
             End Get
         End Property
-        Private ReadOnly Property folderView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property folderView As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get
         End Property
-        Private ReadOnly Property groupView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property groupView As ReportPages.ContentTreeForm
             Get
                 Return catalogPage
             End Get
         End Property
-        Private ReadOnly Property siteView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property siteView As ReportPages.ContentTreeForm
             Get
                 Return fileSummaryPage
             End Get
         End Property
-        Private ReadOnly Property contentTypeView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property contentTypeView As ReportPages.ContentTreeForm
             Get
                 Return errorSummaryPage
             End Get
         End Property
-        Private ReadOnly Property listView As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property listView As ReportPages.ContentTreeForm
             Get
                 Return exportPage
             End Get
@@ -224,22 +224,22 @@ Namespace ActivityReports
         ' Other versions' names for the pages and their controls (each is read where the page's own control is
         ' wired: the filter combo's handler reads mailBox1/summarySortComboBox, the catalog combo's handler
         ' spTreeView1/detailSortComboBox, the resolution tip button's handler the check box and panel it shows).
-        Private ReadOnly Property mailBox1 As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property mailBox1 As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get
         End Property
-        Private ReadOnly Property spTreeView1 As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property spTreeView1 As ReportPages.ContentTreeForm
             Get
                 Return catalogPage
             End Get
         End Property
-        Private ReadOnly Property ContentTreeHost As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property ContentTreeHost As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get
         End Property
-        Private ReadOnly Property ReportConfig As __na3baa5369d1786105fedee4c.ContentTreeForm
+        Private ReadOnly Property ReportConfig As ReportPages.ContentTreeForm
             Get
                 Return activityLogPage
             End Get

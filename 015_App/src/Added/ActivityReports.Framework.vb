@@ -11,7 +11,7 @@ Namespace AppEnvironment
         Implements App.Core.IActivityLogViewer, ItemImport.IProcessStatusHost
 
         ''' <summary>The report's pages (the viewer's TaskActivityPages).</summary>
-        Protected __n2f3b1440e35d6d6775d29dee As List(Of __na3baa5369d1786105fedee4c.ContentTreeForm)
+        Protected __n2f3b1440e35d6d6775d29dee As List(Of ReportPages.ContentTreeForm)
 
         Public Property TaskName As String Implements App.Core.IActivityLogViewer.TaskName
         Public Property TaskType As String Implements App.Core.IActivityLogViewer.TaskType
@@ -25,7 +25,7 @@ Namespace AppEnvironment
                 Return __n2f3b1440e35d6d6775d29dee.Cast(Of App.Grid.IPageView)().ToList()
             End Get
             Set(ByVal value As List(Of App.Grid.IPageView))
-                __n2f3b1440e35d6d6775d29dee = value.Cast(Of __na3baa5369d1786105fedee4c.ContentTreeForm)().ToList()
+                __n2f3b1440e35d6d6775d29dee = value.Cast(Of ReportPages.ContentTreeForm)().ToList()
             End Set
         End Property
 
@@ -93,7 +93,7 @@ Namespace AppEnvironment
 
 End Namespace
 
-Namespace __na3baa5369d1786105fedee4c
+Namespace ReportPages
 
     ''' <summary>A page of the report (012's IPageView).</summary>
     Public Interface ContentTreeForm

@@ -3,7 +3,7 @@ Imports App.ImportOptions
 Imports App.Strings
 Imports Pelvera.SPListX.Exporting
 Imports WizardViews
-Imports __na3baa5369d1786105fedee4c
+Imports ReportPages
 Imports __na963f81adc3205f5338c655e
 Imports __nb1e8df41c34b78e0da4c03e7
 
