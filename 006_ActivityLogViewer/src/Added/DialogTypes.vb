@@ -62,7 +62,7 @@ Namespace App.Dialogs
         End Property
 
         ''' <summary>The saved delimiter of list files; the comma choice when none is saved.</summary>
-        Public Function __n7ad174279e48c03a8958ff8e() As String
+        Public Function GetListDelimiter() As String
             If settings.Tables.Count > 0 AndAlso settings.Tables(0).Rows.Count > 0 AndAlso settings.Tables(0).Columns.Contains(StringTable.DelimiterSettingName()) Then
                 Return settings.Tables(0).Rows(0)(StringTable.DelimiterSettingName()).ToString()
             End If

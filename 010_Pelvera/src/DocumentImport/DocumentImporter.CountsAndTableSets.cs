@@ -27,7 +27,7 @@ namespace DocumentImport
 			{
 				// The separator comes from the import options. An empty value falls back to the
 				// resource default, and the same rule holds in every log writer below.
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -70,7 +70,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -91,7 +91,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();
@@ -112,7 +112,7 @@ namespace DocumentImport
 		{
 			try
 			{
-				string separator = OvKoI.__n7ad174279e48c03a8958ff8e();
+				string separator = OvKoI.GetListDelimiter();
 				if (separator == string.Empty)
 				{
 					separator = Resources.ResourceStrings.ayv();

@@ -9,19 +9,19 @@ namespace ExportHostModel
     public class ExportClient
     {
         /// <summary>The column separator of delimited files: the list separator of the current culture.</summary>
-        public string __n7ad174279e48c03a8958ff8e()
+        public string GetListDelimiter()
         {
             return CultureInfo.CurrentCulture.TextInfo.ListSeparator;
         }
 
         public string GetListSeparator()
         {
-            return __n7ad174279e48c03a8958ff8e();
+            return GetListDelimiter();
         }
 
         public string GetFieldSeparator()
         {
-            return __n7ad174279e48c03a8958ff8e();
+            return GetListDelimiter();
         }
     }
 

@@ -33,7 +33,7 @@ namespace ListExport {
 
                 // An empty delimiter from the settings falls back to the default, so columns never
                 // run together. Every writer below repeats this same fallback.
-                string tokenizer = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizer = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
                 if (tokenizer == String.Empty) {
                     tokenizer = ExportStrings.aee();
                 }
@@ -282,7 +282,7 @@ namespace ListExport {
         /// </summary>
         void WriteCompletedItem() {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();
@@ -341,7 +341,7 @@ namespace ListExport {
 
         void WriteItemSummary() {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();
@@ -375,7 +375,7 @@ namespace ListExport {
         /// </summary>
         void WriteRowToCsv(DataRow metaData, string flNm) {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();
@@ -412,7 +412,7 @@ namespace ListExport {
 
         void WriteFieldActivity() {
             try {
-                string tokenizerToken = __nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string tokenizerToken = __nf776f51e76bf0b3817de4de5.GetListDelimiter();
 
                 if (tokenizerToken == String.Empty) {
                     tokenizerToken = ExportStrings.aee();

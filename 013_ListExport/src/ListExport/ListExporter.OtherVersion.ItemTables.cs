@@ -965,7 +965,7 @@ namespace ListExport
 
                 new ExportContracts.ExportState();
                 // An empty configured separator falls back to a fixed default.
-                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.GetListDelimiter();
                 if (separator == string.Empty)
                 {
                     separator = a.ExportStrings.aee();
@@ -1021,7 +1021,7 @@ namespace ListExport
                 }
 
                 new ExportContracts.ExportState();
-                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                string separator = ExportContracts.__nf776f51e76bf0b3817de4de5.GetListDelimiter();
                 if (separator == string.Empty)
                 {
                     separator = a.ExportStrings.aee();

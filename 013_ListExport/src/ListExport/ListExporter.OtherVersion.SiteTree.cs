@@ -733,7 +733,7 @@ namespace ListExport
                             string itemUrl = dt.GetAttribute(a.ExportStrings.μ());
                             string itemType = dt.GetAttribute(a.ExportStrings.ato());
                             string listName = dt.GetAttribute(a.ExportStrings.abl());
-                            string userName = ExportContracts.__nf776f51e76bf0b3817de4de5.__n7ad174279e48c03a8958ff8e();
+                            string userName = ExportContracts.__nf776f51e76bf0b3817de4de5.GetListDelimiter();
                             // An empty user name is replaced with a fixed label, so the user
                             // column in the report is never blank.
                             if (userName == string.Empty)

@@ -202,7 +202,7 @@ namespace SheetReading {
 					return;
 				}
 				// An empty delimiter setting falls back to Strings.bia().
-				string h1 = __na4e095aa78f13ad9dfa25156.DelimiterSettings.__n7ad174279e48c03a8958ff8e();
+				string h1 = __na4e095aa78f13ad9dfa25156.DelimiterSettings.GetListDelimiter();
 				if(h1 == string.Empty) {
 					h1 = App.Migration.Strings.bia();
 				}

@@ -383,7 +383,7 @@ namespace ListUpdaterEngine
                     Directory.CreateDirectory(taskLogFolder);
                 }
 
-                string delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 // An empty configured delimiter falls back to u.Β(). The same fallback is repeated
                 // wherever a line is written.
                 if (delimiter == string.Empty)
@@ -581,7 +581,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 if (Delimiter == string.Empty)
                 {
                     Delimiter = u.Β();
@@ -633,7 +633,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 if (Delimiter == string.Empty)
                 {
                     Delimiter = u.Β();
@@ -662,7 +662,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.GetListDelimiter();
                 if (Delimiter == string.Empty)
                 {
                     Delimiter = u.Β();

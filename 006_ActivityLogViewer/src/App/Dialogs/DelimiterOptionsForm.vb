@@ -10,14 +10,14 @@ Public Class DelimiterOptionsForm
     ''' </summary>
     Private Sub Dialog_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If Not OvKoI Is Nothing Then
-            Select Case OvKoI.__n7ad174279e48c03a8958ff8e()
+            Select Case OvKoI.GetListDelimiter()
                 Case StringTable.Text8200L2()
                     Me.CommaRadioButton.Checked = True
                 Case StringTable.Text13014L2()
                     Me.TabRadioButton.Checked = True
                 Case Else
                     Me.OthersRadioButton.Checked = True
-                    DelimiterTextBox.Text = OvKoI.__n7ad174279e48c03a8958ff8e()
+                    DelimiterTextBox.Text = OvKoI.GetListDelimiter()
             End Select
         End If
     End Sub

@@ -118,7 +118,7 @@ namespace ExportContracts
     public class ExportWriter : ProductSettings
     {
         /// <summary>The delimiter of the list files.</summary>
-        public string __n7ad174279e48c03a8958ff8e()
+        public string GetListDelimiter()
         {
             return JetTextDelimiter;
         }

@@ -2579,7 +2579,7 @@ namespace App.Models
             exportWriter = new ExportContracts.ExportWriter();
             Pelvera.Windows.Application.Usage.ProductStatisticsManager.CreateInstance();
             separators = new string[2];
-            separators[0] = exportWriter.__n7ad174279e48c03a8958ff8e();
+            separators[0] = exportWriter.GetListDelimiter();
             if (string.IsNullOrEmpty(separators[0]))
             {
                 separators[0] = Messages.bfy();

@@ -244,7 +244,7 @@ namespace Export.Data
             try
             {
                 recorder = new global::Contracts.SessionRecorder();
-                string header = recorder.__n7ad174279e48c03a8958ff8e();
+                string header = recorder.GetListDelimiter();
                 // An empty header from the recorder is replaced by н().
                 if (header == string.Empty)
                 {

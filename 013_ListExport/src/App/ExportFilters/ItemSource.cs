@@ -196,7 +196,7 @@ namespace App.ExportFilters
                     return;
                 }
                 client = new ExportHostModel.ExportClient();
-                string separator = client.__n7ad174279e48c03a8958ff8e();
+                string separator = client.GetListDelimiter();
                 // An empty separator from the client falls back to a fixed default.
                 if (separator == string.Empty)
                 {

@@ -833,7 +833,7 @@ namespace Pelvera.SPListX.Exporting
                     Directory.CreateDirectory(folderPath);
                 }
                 encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
-                string delimitChar = encObj.__n7ad174279e48c03a8958ff8e();
+                string delimitChar = encObj.GetListDelimiter();
                 // An empty delimiter from the settings object falls back to bg.Τ().
                 if (delimitChar == string.Empty)
                 {
@@ -882,7 +882,7 @@ namespace Pelvera.SPListX.Exporting
                     Directory.CreateDirectory(taskLogFolder);
                 }
                 encObj = new __na963f81adc3205f5338c655e.__n38645c4735d4656dc74ee29f();
-                string delimitChar = encObj.__n7ad174279e48c03a8958ff8e();
+                string delimitChar = encObj.GetListDelimiter();
                 if (delimitChar == string.Empty)
                 {
                     delimitChar = bg.Τ();
