@@ -16,7 +16,7 @@ Partial Public Class FormView
         Me.Description = description
     End Sub
 
-    Protected Sub __n74a2824bde629e3a1bc280b5(ByVal targetControl As Control, ByVal message As String, Optional ByVal caption As String = "", Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Exclamation)
+    Protected Sub ShowFieldError(ByVal targetControl As Control, ByVal message As String, Optional ByVal caption As String = "", Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Exclamation)
         ShowErrorMessage(targetControl, message, caption, buttons, icon)
     End Sub
 

@@ -274,7 +274,7 @@ Public Class DestinationSitePage
             ' A blank or whitespace address stops here with a message, before any setting is
             ' changed.
             If Trim(Me.UrlTextBox.Text) = "" Then
-                Me.__n74a2824bde629e3a1bc280b5(Me.UrlTextBox, MessageText.bwk, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Me.ShowFieldError(Me.UrlTextBox, MessageText.bwk, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
             Cursor.Current = Cursors.WaitCursor
@@ -316,7 +316,7 @@ Public Class DestinationSitePage
                 Me.UrlTextBox.Tag = Me.remoteSite.__n35486bd99d56c30be7b46863
             Else
                 Me.UrlTextBox.Tag = ""
-                Me.__n74a2824bde629e3a1bc280b5(Me.UrlTextBox, Me.connectError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Me.ShowFieldError(Me.UrlTextBox, Me.connectError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Logging.LogHost.GetErrorLogWriter.WriteToLog(MessageText.bwl, MessageText.bwm, New Object() {Me.UrlTextBox.Text, Me.connectError})
             End If
             Cursor.Current = Cursors.Default

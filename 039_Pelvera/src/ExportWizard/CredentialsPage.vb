@@ -252,23 +252,23 @@ Partial Friend Class CredentialsPage
             ' Index -1 (nothing chosen) also counts as below 3, so a user name is then required.
             If Me.SourceAuthCombo.SelectedIndex < 3 Then
                 If String.IsNullOrEmpty(sourceUser) Then
-                    __n74a2824bde629e3a1bc280b5(Me.SourceUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.SourceUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
                 ' Rejects a name that starts or ends with dqh, the text used to join domain and
                 ' user, or with elh. Such a name has an empty part on one side.
                 If sourceUser.Trim().StartsWith(Strings2.dqh()) Or sourceUser.Trim().EndsWith(Strings2.dqh()) Or sourceUser.Trim().StartsWith(Strings2.elh()) Or sourceUser.Trim().EndsWith(Strings2.elh()) Then
-                    __n74a2824bde629e3a1bc280b5(Me.SourceUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.SourceUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
             End If
             If Me.DestinationAuthCombo.SelectedIndex < 3 Then
                 If String.IsNullOrEmpty(destinationUser) Then
-                    __n74a2824bde629e3a1bc280b5(Me.DestinationUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.DestinationUserCombo, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
                 If destinationUser.Trim().StartsWith(Strings2.dqh()) Or destinationUser.Trim().EndsWith(Strings2.dqh()) Or destinationUser.Trim().StartsWith(Strings2.elh()) Or destinationUser.Trim().EndsWith(Strings2.elh()) Then
-                    __n74a2824bde629e3a1bc280b5(Me.DestinationUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ShowFieldError(Me.DestinationUserCombo, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If
             End If

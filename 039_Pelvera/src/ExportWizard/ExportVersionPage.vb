@@ -115,12 +115,12 @@ Partial Public Class ExportVersionPage
             ' A bound equal to the value parsed from Strings2.ªЬ() counts as blank, the same way
             ' Load shows it. One blank bound is allowed, but not both.
             If startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()) AndAlso endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ()) Then
-                __n74a2824bde629e3a1bc280b5(StartRangeTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ShowFieldError(StartRangeTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 StartRangeTextBox.Focus()
                 StartRangeTextBox.SelectAll()
             ElseIf Not (startVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ())) AndAlso Not (endVersion = __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(Strings2.ªЬ())) AndAlso startVersion > endVersion Then
-                __n74a2824bde629e3a1bc280b5(EndRangeTextBox, Strings2.ªа(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ShowFieldError(EndRangeTextBox, Strings2.ªа(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 EndRangeTextBox.Focus()
                 EndRangeTextBox.SelectAll()
@@ -129,14 +129,14 @@ Partial Public Class ExportVersionPage
             ' TryParse leaves numberValue at 0 when it fails, so the negative check is harmless
             ' then. Zero is accepted.
             If Not Integer.TryParse(NumberTextBox.Text.Trim(), numberValue) Or numberValue < 0 Then
-                __n74a2824bde629e3a1bc280b5(NumberTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ShowFieldError(NumberTextBox, Strings2.ªЮ(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 NumberTextBox.Focus()
                 NumberTextBox.SelectAll()
             End If
         ElseIf ListedNumberTextBox.Enabled Then
             If Not Integer.TryParse(ListedNumberTextBox.Text.Trim(), numberValue) Or numberValue < 0 Then
-                __n74a2824bde629e3a1bc280b5(ListedNumberTextBox, Strings2.ªб(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ShowFieldError(ListedNumberTextBox, Strings2.ªб(), Strings2.ªЯ(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 isValid = False
                 ListedNumberTextBox.Focus()
                 ListedNumberTextBox.SelectAll()

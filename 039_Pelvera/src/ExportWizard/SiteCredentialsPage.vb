@@ -161,23 +161,23 @@ Friend Class SiteCredentialsPage
 
         Try
             If String.IsNullOrEmpty(UserName) Then
-                __n74a2824bde629e3a1bc280b5(SourceUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(SourceUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
             If UserName.Trim.StartsWith(Strings2.dqh()) = True Or UserName.Trim.EndsWith(Strings2.dqh()) = True Or UserName.Trim.StartsWith(Strings2.elh()) = True Or UserName.Trim.EndsWith(Strings2.elh()) = True Then
-                __n74a2824bde629e3a1bc280b5(SourceUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(SourceUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
             If String.IsNullOrEmpty(UserName1) Then
-                __n74a2824bde629e3a1bc280b5(DestinationUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(DestinationUserComboBox, Strings2.fbp(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 
 
             If UserName1.Trim.StartsWith(Strings2.dqh()) = True Or UserName1.Trim.EndsWith(Strings2.dqh()) = True Or UserName1.Trim.StartsWith(Strings2.elh()) = True Or UserName1.Trim.EndsWith(Strings2.elh()) = True Then
-                __n74a2824bde629e3a1bc280b5(DestinationUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ShowFieldError(DestinationUserComboBox, Strings2.gby(), Logging.LogManager.GetLogger().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
 

@@ -135,7 +135,7 @@ Partial Public Class LookupPage
 
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
-            __n74a2824bde629e3a1bc280b5(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ClearData()
         Finally
             suppressEvents = False
@@ -335,16 +335,16 @@ Partial Public Class LookupPage
 
     Public Overrides Function Validate() As Boolean
         If Trim(FilePathBox.Text) = "" Then
-            __n74a2824bde629e3a1bc280b5(FilePathBox, MessageText.bmb(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, MessageText.bmb(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         ElseIf PreviewButton.Enabled = False Then
-            __n74a2824bde629e3a1bc280b5(FilePathBox, MessageText.bmc(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, MessageText.bmc(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         ElseIf Not (DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Update) And ReferenceColumnBox.SelectedIndex = 0 Then
-            __n74a2824bde629e3a1bc280b5(ReferenceColumnBox, MessageText.bmd(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(ReferenceColumnBox, MessageText.bmd(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         ElseIf DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Mixed And ActionColumnBox.SelectedIndex = 0 Then
-            __n74a2824bde629e3a1bc280b5(ActionColumnBox, MessageText.bme(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(ActionColumnBox, MessageText.bme(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End If
         Return True
@@ -467,7 +467,7 @@ Partial Public Class LookupPage
             ' lastError and lookupSucceeded are filled by TaskRunner_DoWork for the task started
             ' above.
             If Not String.IsNullOrEmpty(lastError) Then
-                __n74a2824bde629e3a1bc280b5(FilePathBox, lastError, BYp5WZ(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                ShowFieldError(FilePathBox, lastError, BYp5WZ(), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             End If
             succeeded = lookupSucceeded
             Me.Refresh()
@@ -733,7 +733,7 @@ Partial Public Class LookupPage
 
         Catch ex As Exception
             Logging.LogHost.GetErrorLogWriter().WriteToLog(MessageText.bkw(), MessageText.bkx(), ex.Message)
-            __n74a2824bde629e3a1bc280b5(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ShowFieldError(FilePathBox, ex.Message, MessageText.bky(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ' ClearData empties the path, which also disables the sheet panel through
             ' FilePathBox_TextChanged.
             ClearData()

@@ -130,14 +130,14 @@ Friend Class ContentTypePage
                         ' A blank or whitespace-only name is rejected, but Save stores the text
                         ' untrimmed, so leading and trailing spaces are kept.
                         If Trim(Me.FolderNameTextBox.Text) = "" Then
-                            __n74a2824bde629e3a1bc280b5(Me.FolderNameTextBox, ResourceStrings.byq(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FolderNameTextBox, ResourceStrings.byq(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                     Case Pelvera.XPlica.Exporting.Model.ContentTypeOptions.CompareWithMetadataFile
                         ' With no metadata file or no columns, the name combos stay empty, so this
                         ' mode cannot pass until a file with columns is set.
                         If Me.FolderNameCombo.SelectedItem Is Nothing Then
-                            __n74a2824bde629e3a1bc280b5(Me.FolderNameCombo, ResourceStrings.byr(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FolderNameCombo, ResourceStrings.byr(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                 End Select
@@ -146,12 +146,12 @@ Friend Class ContentTypePage
                 Select Case Me.FileModeCombo.SelectedIndex + 1
                     Case Pelvera.XPlica.Exporting.Model.ContentTypeOptions.CreateContentType
                         If Trim(Me.FileNameTextBox.Text) = "" Then
-                            __n74a2824bde629e3a1bc280b5(Me.FileNameTextBox, ResourceStrings.bys(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FileNameTextBox, ResourceStrings.bys(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                     Case Pelvera.XPlica.Exporting.Model.ContentTypeOptions.CompareWithMetadataFile
                         If Me.FileNameCombo.SelectedItem Is Nothing Then
-                            __n74a2824bde629e3a1bc280b5(Me.FileNameCombo, ResourceStrings.byt(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            ShowFieldError(Me.FileNameCombo, ResourceStrings.byt(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Return False
                         End If
                 End Select

@@ -205,7 +205,7 @@ Friend Class SystemUserOptionsPage
                             ' skips the test. While the column list is empty, SelectedItem stays
                             ' Nothing and this check fails.
                             If FolderCreatedByUserCombo.Visible AndAlso FolderCreatedByUserCombo.Enabled AndAlso FolderCreatedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FolderCreatedByUserCombo, ResourceStrings.bbu(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FolderCreatedByUserCombo, ResourceStrings.bbu(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
@@ -214,7 +214,7 @@ Friend Class SystemUserOptionsPage
                     Select Case FolderModifiedByCombo.Text
                         Case ResourceStrings.bbr()
                             If FolderModifiedByUserCombo.Visible AndAlso FolderModifiedByUserCombo.Enabled AndAlso FolderModifiedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FolderModifiedByUserCombo, ResourceStrings.bbv(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FolderModifiedByUserCombo, ResourceStrings.bbv(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
@@ -225,7 +225,7 @@ Friend Class SystemUserOptionsPage
                     Select Case FileCreatedByCombo.Text
                         Case ResourceStrings.bbr()
                             If FileCreatedByUserCombo.Visible AndAlso FileCreatedByUserCombo.Enabled AndAlso FileCreatedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FileCreatedByUserCombo, ResourceStrings.bbw(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FileCreatedByUserCombo, ResourceStrings.bbw(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
@@ -234,7 +234,7 @@ Friend Class SystemUserOptionsPage
                     Select Case FileModifiedByCombo.Text
                         Case ResourceStrings.bbr()
                             If FileModifiedByUserCombo.Visible AndAlso FileModifiedByUserCombo.Enabled AndAlso FileModifiedByUserCombo.SelectedItem Is Nothing Then
-                                __n74a2824bde629e3a1bc280b5(FileModifiedByUserCombo, ResourceStrings.bbx(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                ShowFieldError(FileModifiedByUserCombo, ResourceStrings.bbx(), ResourceStrings.ay5xMZ, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Return False
                             End If
                     End Select
