@@ -170,7 +170,7 @@ namespace Cache
                 found = FindNextUrlCacheEntryA(handle, buffer, ref entrySize);
                 // Stops on end of enumeration, on a failure that did not report a larger size, or
                 // on cancellation from the worker.
-                if (!found & ErrorNoMoreItems.Equals(Marshal.GetLastWin32Error()) || !found & entrySize == bufferSize || (worker != null && worker.__n63503696df3665f66c9c53e2()))
+                if (!found & ErrorNoMoreItems.Equals(Marshal.GetLastWin32Error()) || !found & entrySize == bufferSize || (worker != null && worker.CancelRequested()))
                 {
                     break;
                 }

@@ -247,7 +247,7 @@ Namespace ActivityReports
 
                                     ' Stops the current page as soon as this returns True; the
                                     ' outer loop then ends after this page.
-                                    If (ProgressHelper.__n63503696df3665f66c9c53e2()) Then isReaderOpen = False : Exit While
+                                    If (ProgressHelper.CancelRequested()) Then isReaderOpen = False : Exit While
                                 End While
 
                             Catch ex As Exception
@@ -341,7 +341,7 @@ Namespace ActivityReports
                             itemCountLog = itemCountLog + 1
                             ProgressHelper.ShowStatusText(writer.ProcessText, CInt(itemCountLog / RowTotal * 100))
 
-                            If (ProgressHelper.__n63503696df3665f66c9c53e2()) Then Exit While
+                            If (ProgressHelper.CancelRequested()) Then Exit While
                         End While
 
                     End If

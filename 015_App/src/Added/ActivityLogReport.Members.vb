@@ -534,7 +534,7 @@ Namespace WizardViews
             UpdateProgress(statusText, percent)
         End Sub
 
-        Public Function __n63503696df3665f66c9c53e2() As Boolean
+        Public Function CancelRequested() As Boolean
             Return IsCancelled()
         End Function
 

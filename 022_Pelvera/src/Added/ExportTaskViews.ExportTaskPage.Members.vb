@@ -113,7 +113,7 @@ Namespace ExportTaskViews
         End Sub
 
         <Extension()>
-        Public Function __n63503696df3665f66c9c53e2(ByVal updater As ProcessStatusUpdater) As Boolean
+        Public Function CancelRequested(ByVal updater As ProcessStatusUpdater) As Boolean
             Return updater.IsCancelRequested
         End Function
 

@@ -1007,7 +1007,7 @@ Partial Public Class ExportTaskPage
                                 ' This exits only the inner loop. The Finally still commits the
                                 ' partial batch, and the check after the Try then ends the outer
                                 ' loop.
-                                If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
+                                If ProgressWindow.CancelRequested() Then Exit While
                             End While
                         Catch ex As Exception
                             ' A failing batch stops every later batch. The Finally below still
@@ -1018,7 +1018,7 @@ Partial Public Class ExportTaskPage
                         Finally
                             writer.OnEndPage()
                         End Try
-                        If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
+                        If ProgressWindow.CancelRequested() Then Exit While
                     End While
 
                 Else
@@ -1039,7 +1039,7 @@ Partial Public Class ExportTaskPage
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, (severity = -5))
                         processed += 1
                         ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
-                        If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
+                        If ProgressWindow.CancelRequested() Then Exit While
                     End While
                 End If
 
@@ -1162,7 +1162,7 @@ Partial Public Class ExportTaskPage
                                 writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                                 processed += 1
                                 ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
-                                If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
+                                If ProgressWindow.CancelRequested() Then Exit While
                             End While
                         Catch ex As Exception
                             isReady = False
@@ -1180,7 +1180,7 @@ Partial Public Class ExportTaskPage
                         writer.AppendRow(New Object() {IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                         processed += 1
                         ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
-                        If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
+                        If ProgressWindow.CancelRequested() Then Exit While
                     End While
                 End If
 
@@ -1282,7 +1282,7 @@ Partial Public Class ExportTaskPage
                             writer.AppendRow(New Object() {IIf(reader(MessageText.bxo()) Is DBNull.Value, String.Empty, reader(MessageText.bxo())), IIf(reader(MessageText.cgs()) Is DBNull.Value, String.Empty, reader(MessageText.cgs())), IIf(reader(MessageText.cng()) Is DBNull.Value, String.Empty, reader(MessageText.cng())), IIf(reader(MessageText.cjf()) Is DBNull.Value, String.Empty, reader(MessageText.cjf())), IIf(reader(MessageText.cjd()) Is DBNull.Value, String.Empty, reader(MessageText.cjd())), IIf(reader(MessageText.cjh()) Is DBNull.Value, String.Empty, reader(MessageText.cjh()))}, False, False, False)
                             processed += 1
                             ProgressWindow.ShowStatusText(writer.ProcessText, CInt(processed / batchSize * 100))
-                            If ProgressWindow.__n63503696df3665f66c9c53e2() Then Exit While
+                            If ProgressWindow.CancelRequested() Then Exit While
                         End While
                     Catch ex As Exception
                         isReady = False

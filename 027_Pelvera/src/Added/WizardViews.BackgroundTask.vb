@@ -70,7 +70,7 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>True once the user has asked the progress window to cancel.</summary>
-        Public Function __n63503696df3665f66c9c53e2() As Boolean
+        Public Function CancelRequested() As Boolean
             Return IsCancelRequested
         End Function
     End Class

@@ -924,7 +924,7 @@ Public Class FileBrowserForm
                     End Try
                     ' Cancellation is checked after each entry, so a cancelled load leaves a
                     ' partial list and tree.
-                    If taskRunner.__n63503696df3665f66c9c53e2() Then Exit For
+                    If taskRunner.CancelRequested() Then Exit For
                 Next
             Catch ex As Exception
                 LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
@@ -973,7 +973,7 @@ Public Class FileBrowserForm
                         fileInfo = Nothing
                     End Try
 
-                    If taskRunner.__n63503696df3665f66c9c53e2() Then Exit For
+                    If taskRunner.CancelRequested() Then Exit For
                 Next
             Catch ex As Exception
                 LoggerProvider.LogManager.GetErrorLogWriter.WriteToLog( _
@@ -1073,7 +1073,7 @@ Public Class FileBrowserForm
                     RemoteTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), folderNode)
                     ' A cancel stops after the current node; the Finally block still resets the
                     ' runner's flag.
-                    If taskRunner.__n63503696df3665f66c9c53e2() Then
+                    If taskRunner.CancelRequested() Then
                         Return
                     End If
                 Catch ex As Exception

@@ -397,7 +397,7 @@ Public Class PermissionsForm
                     End If
                     _TaskListAssignObj.ShowStatusText(Strings2.dna(), ((_index / _PercentageComplete) * 100))
                     ' On cancellation the loop stops, and the lists keep what was added so far.
-                    If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                    If _TaskListAssignObj.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -434,7 +434,7 @@ Public Class PermissionsForm
                         End If
                     End If
                     _TaskListAssignObj.ShowStatusText(Strings2.dmx(), ((_index / _PercentageComplete) * 100))
-                    If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                    If _TaskListAssignObj.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -527,7 +527,7 @@ Public Class PermissionsForm
                     End Try
                     ' Cancellation is checked after every entry, including ones that threw and
                     ' were logged.
-                    If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                    If _TaskListAssignObj.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -556,7 +556,7 @@ Public Class PermissionsForm
                 Finally
                     targetfile = Nothing
                 End Try
-                If _TaskListAssignObj.__n63503696df3665f66c9c53e2() Then
+                If _TaskListAssignObj.CancelRequested() Then
                     Exit For
                 End If
             Next

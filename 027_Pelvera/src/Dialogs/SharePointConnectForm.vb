@@ -193,7 +193,7 @@ Public Class SharePointConnectForm
                     SummaryTask.ShowStatusText(Strings2.dna(), CInt((processedCount / totalCount) * 100))
                     ' Cancellation is checked after the entry is stored and reported, so the entry
                     ' that sees the cancel is kept.
-                    If SummaryTask.__n63503696df3665f66c9c53e2() Then
+                    If SummaryTask.CancelRequested() Then
                         Exit For
                     End If
                 Next entry
@@ -234,7 +234,7 @@ Public Class SharePointConnectForm
                         _siteFileNames.Add(entry.Key)
                     End If
                     SummaryTask.ShowStatusText(Strings2.dmx(), CInt((processedCount / totalCount) * 100))
-                    If SummaryTask.__n63503696df3665f66c9c53e2() Then
+                    If SummaryTask.CancelRequested() Then
                         Exit For
                     End If
                 Next entry

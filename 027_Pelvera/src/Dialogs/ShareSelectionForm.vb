@@ -222,7 +222,7 @@ Public Class ShareSelectionForm
                         LogManager.GetErrorLogWriter().WriteToLog("", Strings2.dax, ex.Message)
                     End Try
 
-                    If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
+                    If Me.ScanTask.CancelRequested() Then
                         Exit For
                     End If
                 Next
@@ -253,7 +253,7 @@ Public Class ShareSelectionForm
                 Finally
                     newinfo = Nothing
                 End Try
-                If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
+                If Me.ScanTask.CancelRequested() Then
                     Exit For
                 End If
             Next
@@ -755,7 +755,7 @@ Public Class ShareSelectionForm
                         LogManager.GetErrorLogWriter().WriteToLog(Strings2.cyk, Strings2.dax, ex.Message)
                     End Try
 
-                    If Me.ScanTask.__n63503696df3665f66c9c53e2() Then
+                    If Me.ScanTask.CancelRequested() Then
                         Exit For
                     End If
 

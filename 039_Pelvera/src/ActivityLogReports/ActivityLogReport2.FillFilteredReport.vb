@@ -122,7 +122,7 @@ Partial Public Class ActivityLogReport2
                                 ReportHost.ShowStatusText(e.ProcessText, lnStartIndex / lnPageSize * 100)
                                 ' Cancelling leaves this page's row loop and clears bRunning, so
                                 ' the outer loop starts no further page.
-                                If ReportHost.__n63503696df3665f66c9c53e2() Then
+                                If ReportHost.CancelRequested() Then
                                     bRunning = False
                                     Exit While
                                 End If
@@ -151,7 +151,7 @@ Partial Public Class ActivityLogReport2
                         e.AddRow(New Object() {IIf(Reader(ы()) Is DBNull.Value, "", Reader(ы())), IIf(Reader(Е()) Is DBNull.Value, "", Reader(Е())), IIf(Reader(grp()) Is DBNull.Value, "", Reader(grp())), IIf(Reader(grq()) Is DBNull.Value, "", Reader(grq())), IIf(Reader(ы()) Is DBNull.Value, "", Reader(ы())), IIf(Reader(grr()) Is DBNull.Value, "", Reader(grr())), IIf(Reader(grs()) Is DBNull.Value, "", Reader(grs())), IIf(Reader(gsc()) Is DBNull.Value, fhx(), Reader(gsc())), IIf(Reader(gsd()) Is DBNull.Value, "", Reader(gsd())), IIf(Reader(fap()) Is DBNull.Value, "", Reader(fap())), IIf(Reader(fat()) Is DBNull.Value, "", Reader(fat())), IIf(Reader(gpi()) Is DBNull.Value, "", Reader(gpi()))}, False, False, False)
                         lnStartIndex = lnStartIndex + 1
                         ReportHost.ShowStatusText(e.ProcessText, lnStartIndex / lnPageSize * 100)
-                        If ReportHost.__n63503696df3665f66c9c53e2() Then
+                        If ReportHost.CancelRequested() Then
                             Exit While
                         End If
                     End While
@@ -257,7 +257,7 @@ Partial Public Class ActivityLogReport2
                             e.AddRow(New Object() {IIf(Reader(Е()) Is DBNull.Value, "", Reader(Е())), IIf(Reader(grp()) Is DBNull.Value, "", Reader(grp())), IIf(Reader(grq()) Is DBNull.Value, "", Reader(grq())), IIf(Reader(ы()) Is DBNull.Value, "", Reader(ы())), IIf(Reader(grr()) Is DBNull.Value, "", Reader(grr())), IIf(Reader(grs()) Is DBNull.Value, "", Reader(grs())), IIf(Reader(gsc()) Is DBNull.Value, fhx(), Reader(gsc())), IIf(Reader(gsd()) Is DBNull.Value, "", Reader(gsd())), IIf(Reader(fap()) Is DBNull.Value, "", Reader(fap())), IIf(Reader(fat()) Is DBNull.Value, "", Reader(fat())), IIf(Reader(gpi()) Is DBNull.Value, "", Reader(gpi()))}, False, False, False)
                             lnStartIndex = lnStartIndex + 1
                             ReportHost.ShowStatusText(e.ProcessText, lnStartIndex / lnPageSize * 100)
-                            If ReportHost.__n63503696df3665f66c9c53e2() Then
+                            If ReportHost.CancelRequested() Then
                                 bRunning = False
                                 Exit While
                             End If

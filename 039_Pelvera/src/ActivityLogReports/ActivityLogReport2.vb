@@ -173,7 +173,7 @@ Partial Public Class ActivityLogReport2
                                 progress.AddRow(New Object() {IIf(_Reader.Item(ReportStrings.Е()) Is DBNull.Value, "", _Reader.Item(ReportStrings.Е())), IIf(_Reader.Item(ReportStrings.grp()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grp())), IIf(_Reader.Item(ReportStrings.grq()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grq())), IIf(_Reader.Item(ReportStrings.ы()) Is DBNull.Value, "", _Reader.Item(ReportStrings.ы())), IIf(_Reader.Item(ReportStrings.grr()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grr())), IIf(_Reader.Item(ReportStrings.grs()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grs())), IIf(_Reader.Item(ReportStrings.gsc()) Is DBNull.Value, ReportStrings.fhx(), _Reader.Item(ReportStrings.gsc())), IIf(_Reader.Item(ReportStrings.gsd()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gsd())), blueValue, IIf(_Reader.Item(ReportStrings.fap()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fap())), IIf(_Reader.Item(ReportStrings.fat()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fat())), IIf(_Reader.Item(ReportStrings.gpi()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gpi()))}, False, False, False)
                                 i = i + 1
                                 ReportHost.ShowStatusText(progress.ProcessText, CInt(i / j * 100))
-                                If ReportHost.__n63503696df3665f66c9c53e2() Then
+                                If ReportHost.CancelRequested() Then
                                     Exit While
                                 End If
                             End While
@@ -190,7 +190,7 @@ Partial Public Class ActivityLogReport2
                         End Try
                         ' The check is repeated here so a cancel inside a page also stops the
                         ' outer loop.
-                        If ReportHost.__n63503696df3665f66c9c53e2() Then
+                        If ReportHost.CancelRequested() Then
                             Exit While
                         End If
                     End While
@@ -218,7 +218,7 @@ Partial Public Class ActivityLogReport2
                         progress.AddRow(New Object() {IIf(_Reader.Item(ReportStrings.ы()) Is DBNull.Value, "", _Reader.Item(ReportStrings.ы())), IIf(_Reader.Item(ReportStrings.Е()) Is DBNull.Value, "", _Reader.Item(ReportStrings.Е())), IIf(_Reader.Item(ReportStrings.grp()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grp())), IIf(_Reader.Item(ReportStrings.grq()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grq())), IIf(_Reader.Item(ReportStrings.ы()) Is DBNull.Value, "", _Reader.Item(ReportStrings.ы())), IIf(_Reader.Item(ReportStrings.grr()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grr())), IIf(_Reader.Item(ReportStrings.grs()) Is DBNull.Value, "", _Reader.Item(ReportStrings.grs())), IIf(_Reader.Item(ReportStrings.gsc()) Is DBNull.Value, ReportStrings.fhx(), _Reader.Item(ReportStrings.gsc())), IIf(_Reader.Item(ReportStrings.gsd()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gsd())), blueValue, IIf(_Reader.Item(ReportStrings.fap()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fap())), IIf(_Reader.Item(ReportStrings.fat()) Is DBNull.Value, "", _Reader.Item(ReportStrings.fat())), IIf(_Reader.Item(ReportStrings.gpi()) Is DBNull.Value, "", _Reader.Item(ReportStrings.gpi()))}, False, False, translationflag = -5)
                         i = i + 1
                         ReportHost.ShowStatusText(progress.ProcessText, CInt(i / j * 100))
-                        If ReportHost.__n63503696df3665f66c9c53e2() Then
+                        If ReportHost.CancelRequested() Then
                             Exit Do
                         End If
                     Loop
