@@ -76,7 +76,7 @@ Namespace ActivityReports
             ' come back as Nothing.
             taskSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & ReportStrings.cur())
 
-            __n2f3b1440e35d6d6775d29dee = New System.Collections.Generic.List(Of ReportPages.ContentTreeForm)()
+            viewerPages = New System.Collections.Generic.List(Of ReportPages.ContentTreeForm)()
 
             summaryPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.crx())
             summaryPage.Description = ReportStrings.dfb()
@@ -178,9 +178,9 @@ Namespace ActivityReports
             ' The finish page has no description text.
             finishPage.Description = ""
 
-            __n2f3b1440e35d6d6775d29dee.Add(summaryPage)
-            __n2f3b1440e35d6d6775d29dee.Add(settingsPage)
-            __n2f3b1440e35d6d6775d29dee.Add(exportPage)
+            viewerPages.Add(summaryPage)
+            viewerPages.Add(settingsPage)
+            viewerPages.Add(exportPage)
 
             ' A failed settings load is tolerated here: the file summary page is simply left out.
             If taskSettings IsNot Nothing Then
@@ -188,15 +188,15 @@ Namespace ActivityReports
                     ' The file summary page is listed only when physical files are exported, or
                     ' not at all when the settings failed to load. Every page added after the
                     ' export page therefore sits one position later when this page is present.
-                    __n2f3b1440e35d6d6775d29dee.Add(fileSummaryPage)
+                    viewerPages.Add(fileSummaryPage)
                 End If
             End If
 
-            __n2f3b1440e35d6d6775d29dee.Add(catalogPage)
-            __n2f3b1440e35d6d6775d29dee.Add(activityLogPage)
-            __n2f3b1440e35d6d6775d29dee.Add(errorSummaryPage)
-            __n2f3b1440e35d6d6775d29dee.Add(reportPage)
-            __n2f3b1440e35d6d6775d29dee.Add(finishPage)
+            viewerPages.Add(catalogPage)
+            viewerPages.Add(activityLogPage)
+            viewerPages.Add(errorSummaryPage)
+            viewerPages.Add(reportPage)
+            viewerPages.Add(finishPage)
 
             __nc61e5f238f318db99886c974(True)
             __n8097b0987646645d30f73520(True)

@@ -11,7 +11,7 @@ Namespace AppEnvironment
         Implements App.Core.IActivityLogViewer, ItemImport.IProcessStatusHost
 
         ''' <summary>The report's pages (the viewer's TaskActivityPages).</summary>
-        Protected __n2f3b1440e35d6d6775d29dee As List(Of ReportPages.ContentTreeForm)
+        Protected viewerPages As List(Of ReportPages.ContentTreeForm)
 
         Public Property TaskName As String Implements App.Core.IActivityLogViewer.TaskName
         Public Property TaskType As String Implements App.Core.IActivityLogViewer.TaskType
@@ -21,11 +21,11 @@ Namespace AppEnvironment
 
         Public Property TaskActivityPages As List(Of App.Grid.IPageView) Implements App.Core.IActivityLogViewer.TaskActivityPages
             Get
-                If __n2f3b1440e35d6d6775d29dee Is Nothing Then Return New List(Of App.Grid.IPageView)()
-                Return __n2f3b1440e35d6d6775d29dee.Cast(Of App.Grid.IPageView)().ToList()
+                If viewerPages Is Nothing Then Return New List(Of App.Grid.IPageView)()
+                Return viewerPages.Cast(Of App.Grid.IPageView)().ToList()
             End Get
             Set(ByVal value As List(Of App.Grid.IPageView))
-                __n2f3b1440e35d6d6775d29dee = value.Cast(Of ReportPages.ContentTreeForm)().ToList()
+                viewerPages = value.Cast(Of ReportPages.ContentTreeForm)().ToList()
             End Set
         End Property
 

@@ -30,7 +30,7 @@ Namespace ExportTaskViews
     Partial Public Class ExportTaskPage
 
         ''' <summary>The viewer's pages, in the order they are shown (the base's page list).</summary>
-        Private Property __n2f3b1440e35d6d6775d29dee As List(Of IActivityPageView)
+        Private Property viewerPages As List(Of IActivityPageView)
             Get
                 Return _taskActivityPages
             End Get

@@ -50,7 +50,7 @@ Partial Public Class ExportTaskPage
         TaskName = newTaskName
         TaskType = newTaskType
 
-        __n2f3b1440e35d6d6775d29dee = New List(Of IActivityPageView)
+        viewerPages = New List(Of IActivityPageView)
 
         statisticsSection = New __neca58f4f5e79f521473f012b(MessageText.cqo())
         CType(statisticsSection, IActivityPageView).Description = MessageText.cra()
@@ -142,18 +142,18 @@ Partial Public Class ExportTaskPage
         CType(helpSection, IActivityPageView).Description = ""
         helpSection.BannerText = MessageText.crp()
 
-        __n2f3b1440e35d6d6775d29dee.Add(CType(statisticsSection, IActivityPageView))
+        viewerPages.Add(CType(statisticsSection, IActivityPageView))
         ' The details section is added only for the blj() task type. The same check gates the
         ' details sheet in ExportToWorkbook and the summary block in LoadStatistics.
         If newTaskType = MessageText.blj() Then
-            __n2f3b1440e35d6d6775d29dee.Add(CType(detailsSection, IActivityPageView))
+            viewerPages.Add(CType(detailsSection, IActivityPageView))
         End If
-        __n2f3b1440e35d6d6775d29dee.Add(CType(sourceSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(metadataSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(activitySection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(settingsSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(reportSection, IActivityPageView))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(helpSection, IActivityPageView))
+        viewerPages.Add(CType(sourceSection, IActivityPageView))
+        viewerPages.Add(CType(metadataSection, IActivityPageView))
+        viewerPages.Add(CType(activitySection, IActivityPageView))
+        viewerPages.Add(CType(settingsSection, IActivityPageView))
+        viewerPages.Add(CType(reportSection, IActivityPageView))
+        viewerPages.Add(CType(helpSection, IActivityPageView))
 
         __nc61e5f238f318db99886c974(True)
         __n8097b0987646645d30f73520(True)
