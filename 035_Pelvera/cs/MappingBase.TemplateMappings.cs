@@ -43,6 +43,6 @@ namespace Pelvera.XPlica
     {
         public static ColumnStoreManager GetInstance() { return CreateInstance(); }
         public static ColumnStoreManager __n7c6805c69d6f2747d1d935f8() { return CreateInstance(); }
-        public void __nae8954d00b42c4f72eb3491d() { Save(); }
+        public void Persist() { Save(); }
     }
 }

@@ -9,7 +9,7 @@ namespace Pelvera.XPlica
         public static MappingSettings Retrieve(string templateName) { return CreateInstance(templateName, false); }
         public static MappingSettings Load(string templateName) { return CreateInstance(templateName, false); }
         public static MappingSettings __n7c6805c69d6f2747d1d935f8(string templateName) { return CreateInstance(templateName, false); }
-        public void __nae8954d00b42c4f72eb3491d() { Save(); }
+        public void Persist() { Save(); }
         public void Rename(string templateName) { TemplateName = templateName; }
         public void ResetMapping(string templateName)
         {
@@ -24,7 +24,7 @@ namespace Pelvera.XPlica
         public static UserMappingSettings Create(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
         public static UserMappingSettings Retrieve(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
         public static UserMappingSettings __n7c6805c69d6f2747d1d935f8(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
-        public void __nae8954d00b42c4f72eb3491d(bool isUserFile, bool isDomainFile, bool isPermissionFile) { Save(isUserFile, isDomainFile, isPermissionFile); }
+        public void Persist(bool isUserFile, bool isDomainFile, bool isPermissionFile) { Save(isUserFile, isDomainFile, isPermissionFile); }
         public void Rename(string templateName) { TemplateName = templateName; }
         public void ResetMapping(string templateName)
         {

@@ -399,7 +399,7 @@ Partial Public Class ActivityLogViewerForm
             Else
                 session.__n3fcb1812c51c0027b475cedc(True)
             End If
-            session.__nae8954d00b42c4f72eb3491d()
+            session.Persist()
         Catch ex As Exception
             Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.Ў(), Resources2.afa(), ex.Message)
         Finally

@@ -21,12 +21,12 @@ Namespace Core
             Return _silentMode
         End Function
 
-        ''' <summary>Sets the SilentMode setting; __nae8954d00b42c4f72eb3491d stores it.</summary>
+        ''' <summary>Sets the SilentMode setting; Persist stores it.</summary>
         Public Sub __n3fcb1812c51c0027b475cedc(ByVal silentMode As Boolean)
             _silentMode = silentMode
         End Sub
 
-        Public Sub __nae8954d00b42c4f72eb3491d()
+        Public Sub Persist()
             Directory.CreateDirectory(GetAppDataFolder())
             File.WriteAllText(SilentModeFile(), _silentMode.ToString())
         End Sub

@@ -79,7 +79,7 @@ namespace ExportSettingsModel
             EndUpdate();
         }
 
-        public static void __nae8954d00b42c4f72eb3491d()
+        public static void Persist()
         {
             EndUpdate();
         }

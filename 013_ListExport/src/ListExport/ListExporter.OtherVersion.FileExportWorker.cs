@@ -170,7 +170,7 @@ namespace ListExport
                                 ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xe.qr, xe.ZLQ3L, FileHelper.vd(sourceFile), 1, xe.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
 
                                 // update save operation status from active operation cache store
-                                ExportAudit.__nae8954d00b42c4f72eb3491d();
+                                ExportAudit.Persist();
                             }
                             else
                             {
@@ -763,7 +763,7 @@ namespace ListExport
                         // update export status in save operation status store
                         ExportAudit.__n7c6805c69d6f2747d1d935f8();
                         ExportAudit.__nf02b3a0fc59f4ae3d5e1dd83(xo.qr, xo.ZLQ3L, FileHelper.vd(xo.hk), 1, xo.ExportSettings.__n48427b9fcbd9ec5c6fe2d22f());
-                        ExportAudit.__nae8954d00b42c4f72eb3491d();
+                        ExportAudit.Persist();
 
                         // The result check order here differs from ExportFile: the retry check
                         // comes first, then cancellation, then the usage check.

@@ -22,7 +22,7 @@ namespace Pelvera.DocKIT.Controls
             return LoadOrCreate();
         }
 
-        public void __nae8954d00b42c4f72eb3491d()
+        public void Persist()
         {
             Save();
         }

@@ -20,7 +20,7 @@ namespace Pelvera.DocKIT.Controls
             Save();
         }
 
-        public void __nae8954d00b42c4f72eb3491d()
+        public void Persist()
         {
             Save();
         }

@@ -420,7 +420,7 @@ Partial Public Class MetadataMappingForm
     End Sub
 
     Private Sub CommitMetadataSettings()
-        MetadataSettingsHolder.__nae8954d00b42c4f72eb3491d()
+        MetadataSettingsHolder.Persist()
     End Sub
 
     Public Property Destination() As String Implements AppEnvironmentHost.IFormComponents.Destination

@@ -290,7 +290,7 @@ Partial Public Class SetValueForm
                 End If
 
 
-                cltColumnManagerSettings.__nae8954d00b42c4f72eb3491d()
+                cltColumnManagerSettings.Persist()
                 ' The lists are reloaded from the updated settings so the new source appears in
                 ' the combo straight away.
                 Me.listOfUserDefined.Clear()

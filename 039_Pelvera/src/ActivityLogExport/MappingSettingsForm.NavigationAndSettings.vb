@@ -110,7 +110,7 @@ Partial Public Class MappingSettingsForm
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fyk(), Strings2.fyl()))
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fym(), Strings2.fyn()))
                     userMappings.PermissionsMapping.PermissionsList.Add(New MappingPermissions(Strings2.fyo(), Strings2.ddj()))
-                    userMappings.__nae8954d00b42c4f72eb3491d(False, False, True)
+                    userMappings.Persist(False, False, True)
                 End If
                 Dim item As ListViewItem
                 ' TargetListView must already have at least two groups. Group 0 gets five entries
@@ -478,7 +478,7 @@ Partial Public Class MappingSettingsForm
     End Function
 
     Private Sub ApplyMappingSettings()
-        currentMappingSettings.__nae8954d00b42c4f72eb3491d()
+        currentMappingSettings.Persist()
     End Sub
 
     Public Sub ModifyListView(ByVal destination As String, ByVal sourcetype As String, ByVal source As String, ByVal defaultvalue As String, ByVal isItemExists As Boolean) Implements IColumnPage.ModifyListView

@@ -224,7 +224,7 @@ Partial Public Class PermissionsForm
     End Function
 
     Private Sub SaveSettings()
-        settingsMapping.__nae8954d00b42c4f72eb3491d()
+        settingsMapping.Persist()
     End Sub
 
     ''' <summary>
@@ -361,7 +361,7 @@ Partial Public Class PermissionsForm
                         m_objColumnStore.ColumnManager.MetadataColumns.Add(mline.Trim)
                     End If
                 Next
-                m_objColumnStore.__nae8954d00b42c4f72eb3491d()
+                m_objColumnStore.Persist()
             End If
         Catch ex As Exception
             LogService.GetErrorLogWriter().WriteToLog(ReportStrings.din(), ReportStrings.hqb(), ex.Message)
