@@ -32,9 +32,9 @@ Namespace ActivityReports
 
         Dim taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
-        Private summaryPage As ReportPages.__neca58f4f5e79f521473f012b
+        Private summaryPage As ReportPages.BannerGridPage
         Private summaryGrid As System.Windows.Forms.DataGridView
-        Private settingsPage As ReportPages.__neca58f4f5e79f521473f012b
+        Private settingsPage As ReportPages.BannerGridPage
         Private contentGrid As System.Windows.Forms.DataGridView
         Private activityLogPage As ReportPages.__n271d0838e750648650d2934a
         Private activityLogTree As ExportControls.ContentTree
@@ -47,13 +47,13 @@ Namespace ActivityReports
         Private activitySuccessButton As System.Windows.Forms.ToolStripButton
         Private activityGroupByLabel As System.Windows.Forms.ToolStripLabel
 
-        Private errorSummaryPage As ReportPages.__neca58f4f5e79f521473f012b
+        Private errorSummaryPage As ReportPages.BannerGridPage
         Private exportPage As ReportPages.__n271d0838e750648650d2934a
         Private exportStatusStrip As System.Windows.Forms.ToolStrip
         Private exportTipBrowser As System.Windows.Forms.WebBrowser
         Private exportTipButton As System.Windows.Forms.ToolStripButton
 
-        Private fileSummaryPage As ReportPages.__neca58f4f5e79f521473f012b
+        Private fileSummaryPage As ReportPages.BannerGridPage
         Private catalogPage As ReportPages.__n271d0838e750648650d2934a
         Private catalogTipBrowser As System.Windows.Forms.WebBrowser
         Private catalogTipButton As System.Windows.Forms.ToolStripButton
@@ -78,14 +78,14 @@ Namespace ActivityReports
 
             viewerPages = New System.Collections.Generic.List(Of ReportPages.ContentTreeForm)()
 
-            summaryPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.crx())
+            summaryPage = New ReportPages.BannerGridPage(ReportStrings.crx())
             summaryPage.Description = ReportStrings.dfb()
             summaryPage.BannerText = ReportStrings.dfc()
             summaryGrid = CType(summaryPage.ContentView, System.Windows.Forms.DataGridView)
             AddHandler summaryGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
             AddHandler summaryGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
-            settingsPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.crv())
+            settingsPage = New ReportPages.BannerGridPage(ReportStrings.crv())
             settingsPage.Description = ReportStrings.dfd()
             settingsPage.BannerText = ReportStrings.dfe()
             settingsPage.FooterText = ReportStrings.dff()
@@ -132,7 +132,7 @@ Namespace ActivityReports
             AddHandler activitySuccessButton.CheckedChanged, New System.EventHandler(AddressOf Me.ExportCurrentView)
             activityGroupByLabel = activityLogPage.GroupByControl
 
-            errorSummaryPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.crh())
+            errorSummaryPage = New ReportPages.BannerGridPage(ReportStrings.crh())
             errorSummaryPage.Description = ReportStrings.dfi()
             errorSummaryPage.BannerText = ReportStrings.dfj()
 
@@ -143,7 +143,7 @@ Namespace ActivityReports
             exportTipBrowser = exportPage.ResolutionTipBrowserControl
             exportTipButton = exportPage.ShowResolutionTipControl
 
-            fileSummaryPage = New ReportPages.__neca58f4f5e79f521473f012b(ReportStrings.cul())
+            fileSummaryPage = New ReportPages.BannerGridPage(ReportStrings.cul())
             fileSummaryPage.Description = ReportStrings.dfm()
             fileSummaryPage.BannerText = ReportStrings.dfn()
             fileSummaryPage.FooterText = ReportStrings.dff()

@@ -101,7 +101,7 @@ Namespace ReportPages
     End Interface
 
     ''' <summary>A grid page with a banner and a footer (012's IPageFrame shape).</summary>
-    Public Class __neca58f4f5e79f521473f012b
+    Public Class BannerGridPage
         Inherits UserControl
         Implements ContentTreeForm, App.Grid.IPageFrame
 
@@ -165,7 +165,7 @@ Namespace ReportPages
 
     ''' <summary>A page with the grid, the tree grid and the filter strip (012's IViewControls shape).</summary>
     Public Class __n271d0838e750648650d2934a
-        Inherits __neca58f4f5e79f521473f012b
+        Inherits BannerGridPage
 
         Public ReadOnly Property FilterControl As New ToolStripComboBox()
         Public ReadOnly Property ErrorControl As New ToolStripButton() With {.CheckOnClick = True, .Checked = True}
@@ -190,7 +190,7 @@ Namespace ReportPages
 
     ''' <summary>A browser page.</summary>
     Public Class BrowserPage
-        Inherits __neca58f4f5e79f521473f012b
+        Inherits BannerGridPage
 
         Private ReadOnly browser As New WebBrowser() With {.Dock = DockStyle.Fill}
 

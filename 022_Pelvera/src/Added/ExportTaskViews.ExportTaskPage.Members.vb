@@ -4,7 +4,7 @@
 ' - its base AppHost.__nc3601d0239e189703d00cf4d = the viewers' base Pelvera.DMS.Controls.TaskActivityViewerBase, and
 '   SharedControls.X04Xc = its page contract IActivityPageView (both renamed in the page); the base's members under the names
 '   the page calls (its page list, the save and log-folder switches, the cancel flag and the host's progress window);
-' - the page types: __neca58f4f5e79f521473f012b, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
+' - the page types: BannerGridPage, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
 '   FilterableActivityPageView and ActivityPageBrowserView with their banner and footer texts in reach; (project imports)
 '   IFilterablePage = IFilterableActivityPageView, TaskReportPage = the built settings report TaskSummaryViewer;
 ' - in the namespace the page imports (ResultGridSupport): the grid callbacks (the built viewer's
@@ -129,7 +129,7 @@ End Namespace
 Namespace ExportTaskViews
 
     ''' <summary>020's statistics page with its banner and footer.</summary>
-    Public Class __neca58f4f5e79f521473f012b
+    Public Class BannerGridPage
         Inherits ActivityViews.ActivityPageView2
 
         Public Sub New(ByVal viewName As String)

@@ -11,8 +11,8 @@ Namespace ExportTaskViews
 Partial Public Class ExportTaskPage
     Inherits Pelvera.DMS.Controls.TaskActivityViewerBase
 
-    Private statisticsSection As __neca58f4f5e79f521473f012b
-    Private detailsSection As __neca58f4f5e79f521473f012b
+    Private statisticsSection As BannerGridPage
+    Private detailsSection As BannerGridPage
     Private detailsGrid As DataGridView
 
     Private activitySection As FilterableGridSection
@@ -22,7 +22,7 @@ Partial Public Class ExportTaskPage
     Private activitySuccessButton As ToolStripButton
     Private activityIgnoredButton As ToolStripButton
 
-    Private settingsSection As __neca58f4f5e79f521473f012b
+    Private settingsSection As BannerGridPage
 
     Private sourceSection As FilterableGridSection
     Private sourceFilter As ToolStripComboBox
@@ -52,11 +52,11 @@ Partial Public Class ExportTaskPage
 
         viewerPages = New List(Of IActivityPageView)
 
-        statisticsSection = New __neca58f4f5e79f521473f012b(MessageText.cqo())
+        statisticsSection = New BannerGridPage(MessageText.cqo())
         CType(statisticsSection, IActivityPageView).Description = MessageText.cra()
         statisticsSection.BannerText = MessageText.crb()
 
-        detailsSection = New __neca58f4f5e79f521473f012b(MessageText.cqq())
+        detailsSection = New BannerGridPage(MessageText.cqq())
         CType(detailsSection, IActivityPageView).Description = MessageText.crc()
         detailsSection.BannerText = MessageText.crd()
         detailsSection.FooterText = MessageText.cre()
@@ -88,7 +88,7 @@ Partial Public Class ExportTaskPage
         activityIgnoredButton = CType(CType(activitySection, IFilterablePage).IgnoredControl, ToolStripButton)
         AddHandler activityIgnoredButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
-        settingsSection = New __neca58f4f5e79f521473f012b(MessageText.cqt())
+        settingsSection = New BannerGridPage(MessageText.cqt())
         CType(settingsSection, IActivityPageView).Description = MessageText.crh()
         settingsSection.BannerText = MessageText.cri()
 
