@@ -659,7 +659,7 @@ Partial Public Class ActivityLogViewerForm
         LogGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         LogGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
 
-        GridUpdateHelper.__n7a91232eaadbc23fdccf0215(LogGrid)
+        GridUpdateHelper.FitGridColumns(LogGrid)
     End Sub
 
     Private Sub UpdateStatus()

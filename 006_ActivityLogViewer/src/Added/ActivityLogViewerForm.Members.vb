@@ -91,7 +91,7 @@ Namespace Core
             DocumentTools.DataGridHelper.AppendRow(grid, New Object() {text})
         End Sub
 
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As DataGridView)
+        Public Shared Sub FitGridColumns(ByVal grid As DataGridView)
             DocumentTools.DataGridHelper.EnsureMinimumColumnWidth(grid)
         End Sub
 

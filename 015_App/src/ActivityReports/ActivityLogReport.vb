@@ -227,7 +227,7 @@ Namespace ActivityReports
                     ' resize the columns and the user can still drag them.
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
-                    AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
+                    AppEnvironment.NativeHandles.FitGridColumns(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
                     AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
@@ -244,7 +244,7 @@ Namespace ActivityReports
                     grid.Columns(ReportStrings.Ο()).SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
-                    AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
+                    AppEnvironment.NativeHandles.FitGridColumns(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
                     ' This pairs with the call that takes the grid handle at the start of this
                     ' case, and runs after the rebuild is complete.
@@ -413,7 +413,7 @@ Namespace ActivityReports
                     grid.Columns(ReportStrings.Ο()).SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
-                    AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
+                    AppEnvironment.NativeHandles.FitGridColumns(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
                     AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 

@@ -136,17 +136,17 @@ Namespace AppEnvironment
         End Sub
 
         ''' <summary>Releases the lock and redraws the grid with its new columns.</summary>
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As Control)
+        Public Shared Sub FitGridColumns(ByVal grid As Control)
             SetActiveHandle(IntPtr.Zero)
             grid.Refresh()
         End Sub
 
         Public Shared Sub ResizeColumns(ByVal grid As Control)
-            __n7a91232eaadbc23fdccf0215(grid)
+            FitGridColumns(grid)
         End Sub
 
         Public Shared Sub PFlbh(ByVal grid As Control)
-            __n7a91232eaadbc23fdccf0215(grid)
+            FitGridColumns(grid)
         End Sub
     End Class
 End Namespace

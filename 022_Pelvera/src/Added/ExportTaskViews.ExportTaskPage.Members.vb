@@ -19,7 +19,7 @@
 ' - ListUpdaterEngine.TaskRunnerCore: the runner whose data sets the loaders read (023's ListUpdaterEngine/TaskRunnerCore*.cs, out of the build, is
 '   an obfuscated version of TaskRunnerCore: this class joins the names the page calls to the engine TaskRunnerCore);
 ' - the progress window's members under the names the page calls (027's WizardViews.BackgroundTask has the same names);
-' - AppHost.WindowRedrawLock.__n7a91232eaadbc23fdccf0215 = 027's Contracts.GridHelper (the column widths);
+' - AppHost.WindowRedrawLock.FitGridColumns = 027's Contracts.GridHelper (the column widths);
 ' - the string table MessageText's members: placeholders (their own names); bxo and bxq, which the page calls with
 '   parentheses, are functions in ScheduleTaskUi.DestinationSite.vb (its designer reads them without).
 Imports System.Runtime.CompilerServices
@@ -289,8 +289,8 @@ Namespace AppHost
 
     Partial Class WindowRedrawLock
 
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As DataGridView)
-            Contracts.GridHelper.__n7a91232eaadbc23fdccf0215(grid)
+        Public Shared Sub FitGridColumns(ByVal grid As DataGridView)
+            Contracts.GridHelper.FitGridColumns(grid)
         End Sub
 
     End Class

@@ -180,7 +180,7 @@ Partial Public Class ExportTaskPage
                 ' those widths, so later rows do not resize them.
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+                WindowRedrawLock.FitGridColumns(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
 
             Case MessageText.cqq()
@@ -196,7 +196,7 @@ Partial Public Class ExportTaskPage
                 grid.Columns(MessageText.cjd()).SortMode = DataGridViewColumnSortMode.NotSortable
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+                WindowRedrawLock.FitGridColumns(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
                 WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
@@ -265,7 +265,7 @@ Partial Public Class ExportTaskPage
                 grid.Columns(MessageText.cjd()).SortMode = DataGridViewColumnSortMode.NotSortable
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+                WindowRedrawLock.FitGridColumns(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
                 WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
@@ -1634,7 +1634,7 @@ Partial Public Class ExportTaskPage
 
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-        WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
+        WindowRedrawLock.FitGridColumns(grid)
     End Sub
 
     ''' <summary>

@@ -1443,7 +1443,7 @@ Partial Public Class ImportResultsForm
     Private Sub ResizeSummaryView(ByVal grid As System.Windows.Forms.DataGridView)
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-        GridHelper.__n7a91232eaadbc23fdccf0215(grid)
+        GridHelper.FitGridColumns(grid)
 
     End Sub
 #End Region

@@ -39,7 +39,7 @@ Namespace Contracts
         End Sub
 
         ''' <summary>Widens every column to the minimum when the first one is narrower.</summary>
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As DataGridView)
+        Public Shared Sub FitGridColumns(ByVal grid As DataGridView)
             DataGridHelper.EnsureMinimumColumnWidth(grid)
         End Sub
     End Class

@@ -54,7 +54,7 @@ Namespace AppHost
         End Sub
 
         ''' <summary>Fits the columns to their contents (MetadataForm: FitColumnWidths).</summary>
-        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As System.Windows.Forms.DataGridView)
+        Public Shared Sub FitGridColumns(ByVal grid As System.Windows.Forms.DataGridView)
             AutoResizeColumns(grid)
         End Sub
 

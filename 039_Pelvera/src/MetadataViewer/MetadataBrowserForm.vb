@@ -449,7 +449,7 @@ Partial Public Class MetadataBrowserForm
 
     Private Sub ApplyAutosize()
         Me.MetadataDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-        AppHost.GridHelper.__n7a91232eaadbc23fdccf0215(MetadataDataGridView)
+        AppHost.GridHelper.FitGridColumns(MetadataDataGridView)
     End Sub
 
     Private Function CellValueToDouble(ByVal value As Object) As Double
