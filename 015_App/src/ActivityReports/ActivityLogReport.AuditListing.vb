@@ -253,7 +253,7 @@ Namespace ActivityReports
                             Catch ex As Exception
                                 isReaderOpen = False
                                 Logging.LogManager.Instance.WriteToLog(ReportStrings.csc, ReportStrings.cyi, ReportStrings.cwz, ex.Message)
-                                System.Windows.Forms.MessageBox.Show(ProgressHelper.__n225c919d3a5af953c53f6bef, ex.Message, writer.ProcessText, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                                System.Windows.Forms.MessageBox.Show(ProgressHelper.StatusWindow, ex.Message, writer.ProcessText, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                             Finally
                                 writer.OnEndPage()
                             End Try

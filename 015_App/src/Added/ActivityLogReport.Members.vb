@@ -538,7 +538,7 @@ Namespace WizardViews
             Return IsCancelled()
         End Function
 
-        Public ReadOnly Property __n225c919d3a5af953c53f6bef As IWin32Window
+        Public ReadOnly Property StatusWindow As IWin32Window
             Get
                 Return OwnerWindow()
             End Get

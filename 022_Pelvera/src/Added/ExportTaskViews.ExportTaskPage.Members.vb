@@ -118,7 +118,7 @@ Namespace ExportTaskViews
         End Function
 
         <Extension()>
-        Public Function __n225c919d3a5af953c53f6bef(ByVal updater As ProcessStatusUpdater) As Object
+        Public Function StatusWindow(ByVal updater As ProcessStatusUpdater) As Object
             Return updater.UpdaterUI
         End Function
 

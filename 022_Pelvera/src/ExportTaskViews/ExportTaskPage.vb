@@ -1014,7 +1014,7 @@ Partial Public Class ExportTaskPage
                             ' commits the rows added before the failure.
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.cok(), ex.Message})
-                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.OnEndPage()
                         End Try
@@ -1167,7 +1167,7 @@ Partial Public Class ExportTaskPage
                         Catch ex As Exception
                             isReady = False
                             LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cnt(), New Object() {MessageText.cnh(), ex.Message})
-                            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             writer.OnEndPage()
                         End Try
@@ -1287,7 +1287,7 @@ Partial Public Class ExportTaskPage
                     Catch ex As Exception
                         isReady = False
                         LogHost.GetErrorLogWriter().WriteToLog(MessageText.bld(), MessageText.cne(), New Object() {MessageText.cnh(), ex.Message})
-                        MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, writer.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         writer.OnEndPage()
                     End Try
@@ -1824,7 +1824,7 @@ Partial Public Class ExportTaskPage
             ' A failure skips every sheet after it; the error is logged and shown in a message
             ' box.
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckp(), New Object() {MessageText.ckq(), ex.Message})
-            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckr(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, MessageText.ckr(), MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If Not (command Is Nothing) Then
                 command.Dispose()
@@ -1877,7 +1877,7 @@ Partial Public Class ExportTaskPage
 
         Catch ex As Exception
             LogHost.GetErrorLogWriter().WriteToLog(MessageText.cio(), MessageText.ckf(), New Object() {sqlCommand, ex.Message})
-            MessageBox.Show(CType(ProgressWindow.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, MessageText.ckg(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(CType(ProgressWindow.StatusWindow(), IWin32Window), ex.Message, MessageText.ckg(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             succeeded = False
         Finally
             If Not (command Is Nothing) Then

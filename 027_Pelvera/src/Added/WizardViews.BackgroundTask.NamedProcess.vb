@@ -18,7 +18,7 @@ Namespace WizardViews
             StartProcess(parent, processName, processStartInfo)
         End Sub
 
-        Public Function __n225c919d3a5af953c53f6bef() As System.Windows.Forms.IWin32Window
+        Public Function StatusWindow() As System.Windows.Forms.IWin32Window
             Return UpdaterUI
         End Function
 

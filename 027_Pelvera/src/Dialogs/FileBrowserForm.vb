@@ -1293,7 +1293,7 @@ Public Class FileBrowserForm
                         MessageBox.Show(Strings2.czm, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Catch ex As Exception
-                    MessageBox.Show(taskRunner.__n225c919d3a5af953c53f6bef(), Strings2.czn & ex.Message, Me.Text, _
+                    MessageBox.Show(taskRunner.StatusWindow(), Strings2.czn & ex.Message, Me.Text, _
                                     MessageBoxButtons.OK, MessageBoxIcon.Information)
                     isValid = False
                 End Try

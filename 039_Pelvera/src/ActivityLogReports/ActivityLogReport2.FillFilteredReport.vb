@@ -130,7 +130,7 @@ Partial Public Class ActivityLogReport2
                         Catch ex As Exception
                             bRunning = False
                             LogService.GetErrorLogWriter().WriteToLog(grn(), gsw(), New Object() {gse(), ex.Message})
-                            MessageBox.Show(ReportHost.__n225c919d3a5af953c53f6bef(), ex.Message, e.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(ReportHost.StatusWindow(), ex.Message, e.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Finally
                             e.OnEndPage()
                         End Try
@@ -267,7 +267,7 @@ Partial Public Class ActivityLogReport2
                         ' the page.
                         bRunning = False
                         LogService.GetErrorLogWriter().WriteToLog(grn(), gsj(), New Object() {gse(), ex.Message})
-                        MessageBox.Show(ReportHost.__n225c919d3a5af953c53f6bef(), ex.Message, e.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(ReportHost.StatusWindow(), ex.Message, e.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         e.OnEndPage()
                     End Try

@@ -182,7 +182,7 @@ Partial Public Class ActivityLogReport2
                             ' is logged and shown to the user.
                             isOK = False
                             Logging.LogService.GetErrorLogWriter().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gtn(), ex.Message)
-                            MessageBox.Show(ReportHost.__n225c919d3a5af953c53f6bef(), ex.Message, progress.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                            MessageBox.Show(ReportHost.StatusWindow(), ex.Message, progress.ProcessText, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                         Finally
                             ' This runs even on failure, so every OnBeginPage has a matching
                             ' OnEndPage.

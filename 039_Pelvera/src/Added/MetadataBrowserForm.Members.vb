@@ -27,7 +27,7 @@ Namespace WizardViews
         End Sub
 
         ''' <summary>The status window (MetadataForm: UpdaterUI).</summary>
-        Public Function __n225c919d3a5af953c53f6bef() As System.Windows.Forms.Form
+        Public Function StatusWindow() As System.Windows.Forms.Form
             Return Dialog
         End Function
 

@@ -308,7 +308,7 @@ Partial Public Class MetadataBrowserForm
 
             processStatusUpdater.SetMarqueeStyle(False)
 
-            processStatusUpdater.__n225c919d3a5af953c53f6bef().Refresh()
+            processStatusUpdater.StatusWindow().Refresh()
 
             ' Exit Sub here still runs the Finally block, so a cancelled load still reports 100,
             ' sets the buttons and totals only the rows added so far. Rows are read by 1-based i

@@ -476,7 +476,7 @@ Partial Public Class ReferenceSettingsDialog
                     Me.currentList = Me.currentListResult.GetList()
                 Case Else
                     Me.currentList = Nothing
-                    MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
+                    MessageBox.Show(CType(Me.Notifier.StatusWindow(), IWin32Window), ResourceStrings.cyl(), _
                                     AppHost.GetErrorLogWriter().ProductName, _
                                     MessageBoxButtons.OK, _
                                     MessageBoxIcon.Exclamation)
@@ -499,11 +499,11 @@ Partial Public Class ReferenceSettingsDialog
         Catch ex As RemoteException
             ' The Tag is cleared after a failure so that Go can retry the same URL.
             Me.UrlTextBox.Tag = ""
-            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(CType(Me.Notifier.StatusWindow(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
         Catch ex As System.Exception
             Me.UrlTextBox.Tag = ""
-            MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(CType(Me.Notifier.StatusWindow(), IWin32Window), ex.Message, AppHost.GetErrorLogWriter().ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             AppHost.GetErrorLogWriter().WriteToLog(ResourceStrings.dit(), ResourceStrings.cyn(), ex.Message)
         End Try
 
