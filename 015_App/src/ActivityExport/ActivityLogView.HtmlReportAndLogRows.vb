@@ -17,14 +17,14 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Case StringResources.cqe()
                 ' CType throws InvalidCastException if the payload is not this type. This handler
                 ' has no Catch, so the exception leaves the event.
-                StartExport(CType(e.nDYHUZ(), __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f))
+                StartExport(CType(e.nDYHUZ(), TreeGridControls.__n6dba1da4e26fd197616d7f1f))
             Case StringResources.cqf()
                 processStatusUpdater1.SetMarqueeStyle(True)
                 processStatusUpdater1.ShowStatusText(StringResources.cqd(), 100)
         End Select
     End Sub
 
-    Private Sub StartExport(ByVal _solution As __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f)
+    Private Sub StartExport(ByVal _solution As TreeGridControls.__n6dba1da4e26fd197616d7f1f)
         ' The five-argument overload stores only the sourceTree target, so this writer routes root
         ' rows only.
         Dim pageProcessor = New GridRowWriter(Me, _solution, StringResources.cqd(), True, True)
@@ -394,7 +394,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             Me.mProcessText = _processText
         End Sub
 
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As __nb1e8df41c34b78e0da4c03e7.__ne74484febcf386fcc59cd9a1, ByVal _processText As String, ByVal isTreeView As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal processTreeGrid As TreeGridControls.__ne74484febcf386fcc59cd9a1, ByVal _processText As String, ByVal isTreeView As Boolean)
             Me.solution = _solution
             Me.gridTree = processTreeGrid
             ' With autosizing off, the grid does not re-measure row heights as rows are added.
@@ -406,7 +406,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         ''' This overload sets only solution, sourceTree and the process text; grid and gridTree
         ''' stay Nothing. AddRow and AddTreeRootRow need an instance built by another constructor.
         ''' </summary>
-        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
+        Public Sub New(ByVal _solution As ActivityLogView, ByVal treeGridSolution As TreeGridControls.__n6dba1da4e26fd197616d7f1f, ByVal _processText As String, ByVal isTree As Boolean, ByVal istree1 As Boolean)
             Me.solution = _solution
             Me.sourceTree = treeGridSolution
             Me.mProcessText = _processText
@@ -418,10 +418,10 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         Private grid As DataGridView = Nothing
 
         'Export treeview
-        Private gridTree As __nb1e8df41c34b78e0da4c03e7.__ne74484febcf386fcc59cd9a1 = Nothing
+        Private gridTree As TreeGridControls.__ne74484febcf386fcc59cd9a1 = Nothing
 
         'Treegrid variable
-        Private sourceTree As __nb1e8df41c34b78e0da4c03e7.__n6dba1da4e26fd197616d7f1f = Nothing
+        Private sourceTree As TreeGridControls.__n6dba1da4e26fd197616d7f1f = Nothing
 
         Private rowCount As Long
 #End Region

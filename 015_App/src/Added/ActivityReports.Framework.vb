@@ -239,7 +239,7 @@ Namespace ExportControls
 
     Public Delegate Sub __n0d2899dba67b451eb72eea80(ByVal sender As Object, ByVal e As BandEventArgs)
     Public Delegate Sub aAyyu(ByVal sender As Object, ByVal e As ExportEventArgs)
-    Public Delegate Sub __nb342c0b3baaec8fc22541b21(ByVal sender As Object, ByVal e As __nb1e8df41c34b78e0da4c03e7.__nd52bcce7f493f4b76010beba)
+    Public Delegate Sub __nb342c0b3baaec8fc22541b21(ByVal sender As Object, ByVal e As TreeGridControls.__nd52bcce7f493f4b76010beba)
 
     ''' <summary>The tree column.</summary>
     Public Class __nf1ebf0eb3d154d7457e488a6
@@ -284,7 +284,7 @@ Namespace ExportControls
 
 End Namespace
 
-Namespace __nb1e8df41c34b78e0da4c03e7
+Namespace TreeGridControls
     Public Class __nd52bcce7f493f4b76010beba
         Inherits EventArgs
     End Class

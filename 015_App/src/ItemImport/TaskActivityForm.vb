@@ -5,7 +5,7 @@ Imports Pelvera.SPListX.Exporting
 Imports WizardViews
 Imports ReportPages
 Imports __na963f81adc3205f5338c655e
-Imports __nb1e8df41c34b78e0da4c03e7
+Imports TreeGridControls
 
 
 Namespace ItemImport
