@@ -435,7 +435,7 @@ Public Class FileBrowserForm
         ElseIf remoteNode Is Nothing Then
             MessageBox.Show(Strings2.dcl, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         ElseIf String.Compare(remoteNode.__na125081a0ea7a5c88b26f709.Trim, NameTextBox.Text.Trim, True, CultureInfo.InvariantCulture) = 0 AndAlso Not (CInt( _
-                    remoteNode.__nf709115adf08c2bcdd76ebee) = 256 Or CInt(remoteNode.__nf709115adf08c2bcdd76ebee) = 128) Then
+                    remoteNode.NodeType) = 256 Or CInt(remoteNode.NodeType) = 128) Then
             MessageBox.Show(Strings2.dcl, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Else
             RunTask(Nothing, Strings2.cze)

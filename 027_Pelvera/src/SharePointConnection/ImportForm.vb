@@ -359,7 +359,7 @@ Public Class ImportForm
             MessageBox.Show(UiText.dic(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ElseIf destinationNode Is Nothing Then
             MessageBox.Show(UiText.did(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        ElseIf (String.Compare(destinationNode.__na125081a0ea7a5c88b26f709().Trim(), DestinationURLTextBox.Text.Trim(), True, CultureInfo.InvariantCulture) = 0) AndAlso Not ((destinationNode.__nf709115adf08c2bcdd76ebee = SPTreeNodeType.Library) Or (destinationNode.__nf709115adf08c2bcdd76ebee = SPTreeNodeType.Folder)) Then
+        ElseIf (String.Compare(destinationNode.__na125081a0ea7a5c88b26f709().Trim(), DestinationURLTextBox.Text.Trim(), True, CultureInfo.InvariantCulture) = 0) AndAlso Not ((destinationNode.NodeType = SPTreeNodeType.Library) Or (destinationNode.NodeType = SPTreeNodeType.Folder)) Then
             MessageBox.Show(UiText.did(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ExecuteProgressDialogBoxThread(Nothing, UiText.dfd())

@@ -4,7 +4,7 @@
 Namespace DestinationTrees
 
     Public Interface DestinationTreeNode
-        ReadOnly Property __nf709115adf08c2bcdd76ebee As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType
+        ReadOnly Property NodeType As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType
         Function __na125081a0ea7a5c88b26f709() As String
         Sub Expand()
     End Interface
@@ -16,7 +16,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
     Partial Public Class SPTreeNode
         Implements DestinationTrees.DestinationTreeNode
 
-        Private ReadOnly Property DestinationNodeType As SPTreeNodeType Implements DestinationTrees.DestinationTreeNode.__nf709115adf08c2bcdd76ebee
+        Private ReadOnly Property DestinationNodeType As SPTreeNodeType Implements DestinationTrees.DestinationTreeNode.NodeType
             Get
                 Return Type
             End Get

@@ -10,7 +10,7 @@ Namespace DestinationTrees
     Public Interface RemoteTreeNode
         Inherits DestinationTreeNode
         ''' <summary>The node's kind by the other version's number.</summary>
-        Shadows ReadOnly Property __nf709115adf08c2bcdd76ebee As Integer
+        Shadows ReadOnly Property NodeType As Integer
     End Interface
 
     ''' <summary>The other version's numbers of the node kinds FileBrowserForm names: 256 a library, 128 a folder.</summary>
@@ -45,7 +45,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
     Partial Public Class SPTreeNode
         Implements DestinationTrees.RemoteTreeNode
 
-        Private ReadOnly Property RemoteNodeType As Integer Implements DestinationTrees.RemoteTreeNode.__nf709115adf08c2bcdd76ebee
+        Private ReadOnly Property RemoteNodeType As Integer Implements DestinationTrees.RemoteTreeNode.NodeType
             Get
                 Return DestinationTrees.RemoteTreeNodeTypes.ToNumber(Type)
             End Get
