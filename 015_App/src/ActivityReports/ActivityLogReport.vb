@@ -36,7 +36,7 @@ Namespace ActivityReports
         Private summaryGrid As System.Windows.Forms.DataGridView
         Private settingsPage As ReportPages.BannerGridPage
         Private contentGrid As System.Windows.Forms.DataGridView
-        Private activityLogPage As ReportPages.__n271d0838e750648650d2934a
+        Private activityLogPage As ReportPages.FilterGridPage
         Private activityLogTree As ExportControls.ContentTree
         Private activityTipBrowser As System.Windows.Forms.WebBrowser
         Private activityTipButton As System.Windows.Forms.ToolStripButton
@@ -48,13 +48,13 @@ Namespace ActivityReports
         Private activityGroupByLabel As System.Windows.Forms.ToolStripLabel
 
         Private errorSummaryPage As ReportPages.BannerGridPage
-        Private exportPage As ReportPages.__n271d0838e750648650d2934a
+        Private exportPage As ReportPages.FilterGridPage
         Private exportStatusStrip As System.Windows.Forms.ToolStrip
         Private exportTipBrowser As System.Windows.Forms.WebBrowser
         Private exportTipButton As System.Windows.Forms.ToolStripButton
 
         Private fileSummaryPage As ReportPages.BannerGridPage
-        Private catalogPage As ReportPages.__n271d0838e750648650d2934a
+        Private catalogPage As ReportPages.FilterGridPage
         Private catalogTipBrowser As System.Windows.Forms.WebBrowser
         Private catalogTipButton As System.Windows.Forms.ToolStripButton
         Private catalogGroupByLabel As System.Windows.Forms.ToolStripLabel
@@ -93,7 +93,7 @@ Namespace ActivityReports
             AddHandler contentGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
             AddHandler contentGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
-            activityLogPage = New ReportPages.__n271d0838e750648650d2934a(ReportStrings.crt())
+            activityLogPage = New ReportPages.FilterGridPage(ReportStrings.crt())
             activityLogPage.Description = ReportStrings.dfg()
             activityLogPage.BannerText = ReportStrings.dfh()
             ' contentGrid is reassigned here, so it no longer refers to the settings grid. The
@@ -136,7 +136,7 @@ Namespace ActivityReports
             errorSummaryPage.Description = ReportStrings.dfi()
             errorSummaryPage.BannerText = ReportStrings.dfj()
 
-            exportPage = New ReportPages.__n271d0838e750648650d2934a(ReportStrings.cum())
+            exportPage = New ReportPages.FilterGridPage(ReportStrings.cum())
             exportPage.Description = ReportStrings.dfk()
             exportPage.BannerText = ReportStrings.dfl()
             exportStatusStrip = exportPage.StatusControl
@@ -148,7 +148,7 @@ Namespace ActivityReports
             fileSummaryPage.BannerText = ReportStrings.dfn()
             fileSummaryPage.FooterText = ReportStrings.dff()
 
-            catalogPage = New ReportPages.__n271d0838e750648650d2934a(ReportStrings.crr())
+            catalogPage = New ReportPages.FilterGridPage(ReportStrings.crr())
             catalogPage.Description = ReportStrings.dfo()
             catalogPage.BannerText = ReportStrings.dfp()
             catalogTipBrowser = catalogPage.ResolutionTipBrowserControl

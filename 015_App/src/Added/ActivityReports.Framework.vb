@@ -164,7 +164,7 @@ Namespace ReportPages
     End Class
 
     ''' <summary>A page with the grid, the tree grid and the filter strip (012's IViewControls shape).</summary>
-    Public Class __n271d0838e750648650d2934a
+    Public Class FilterGridPage
         Inherits BannerGridPage
 
         Public ReadOnly Property FilterControl As New ToolStripComboBox()
