@@ -198,7 +198,7 @@ Namespace ActivityReports
             viewerPages.Add(reportPage)
             viewerPages.Add(finishPage)
 
-            __nc61e5f238f318db99886c974(True)
+            EnableSave(True)
             __n8097b0987646645d30f73520(True)
         End Sub
 

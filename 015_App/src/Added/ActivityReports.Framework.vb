@@ -47,7 +47,7 @@ Namespace AppEnvironment
         Private exportEnabled As Boolean
         Private logFolderShown As Boolean
 
-        Protected Sub __nc61e5f238f318db99886c974(ByVal enabled As Boolean)
+        Protected Sub EnableSave(ByVal enabled As Boolean)
             exportEnabled = enabled
         End Sub
 

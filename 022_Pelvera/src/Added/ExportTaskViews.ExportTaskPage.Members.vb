@@ -57,7 +57,7 @@ Namespace ExportTaskViews
         End Property
 
         ''' <summary>Lets the host save the pages to a workbook.</summary>
-        Private Sub __nc61e5f238f318db99886c974(ByVal enabled As Boolean)
+        Private Sub EnableSave(ByVal enabled As Boolean)
             CanSerialize = enabled
         End Sub
 

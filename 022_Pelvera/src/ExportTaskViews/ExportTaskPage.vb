@@ -155,7 +155,7 @@ Partial Public Class ExportTaskPage
         viewerPages.Add(CType(reportSection, IActivityPageView))
         viewerPages.Add(CType(helpSection, IActivityPageView))
 
-        __nc61e5f238f318db99886c974(True)
+        EnableSave(True)
         __n8097b0987646645d30f73520(True)
 
     End Sub
