@@ -199,7 +199,7 @@ Namespace ActivityReports
             viewerPages.Add(finishPage)
 
             EnableSave(True)
-            __n8097b0987646645d30f73520(True)
+            EnableLogFolder(True)
         End Sub
 
         ''' <summary>

@@ -51,7 +51,7 @@ Namespace AppEnvironment
             exportEnabled = enabled
         End Sub
 
-        Protected Sub __n8097b0987646645d30f73520(ByVal shown As Boolean)
+        Protected Sub EnableLogFolder(ByVal shown As Boolean)
             logFolderShown = shown
         End Sub
 

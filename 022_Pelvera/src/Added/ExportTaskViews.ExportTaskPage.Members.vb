@@ -62,7 +62,7 @@ Namespace ExportTaskViews
         End Sub
 
         ''' <summary>Lets the host open the run's log folder.</summary>
-        Private Sub __n8097b0987646645d30f73520(ByVal enabled As Boolean)
+        Private Sub EnableLogFolder(ByVal enabled As Boolean)
             CanOpenLogFolder = enabled
         End Sub
 

@@ -156,7 +156,7 @@ Partial Public Class ExportTaskPage
         viewerPages.Add(CType(helpSection, IActivityPageView))
 
         EnableSave(True)
-        __n8097b0987646645d30f73520(True)
+        EnableLogFolder(True)
 
     End Sub
 
