@@ -105,7 +105,7 @@ Namespace ActivityReports
             activityLogTree = CType(activityLogPage.ContentTreeView, ExportControls.ContentTree)
             activityLogTree.__nc1d088199a635254ca8b19b4(New ExportControls.__n0d2899dba67b451eb72eea80(AddressOf Me.StartReportOnBandChange))
             activityLogTree.gcZYf(New ExportControls.aAyyu(AddressOf Me.IgnoreExportEvent))
-            activityLogTree.__n08451c71e8e99132c5c749bc(New ExportControls.__nb342c0b3baaec8fc22541b21(AddressOf Me.ResetCursorOnFinish))
+            activityLogTree.__n08451c71e8e99132c5c749bc(New ExportControls.TreeFinishedHandler(AddressOf Me.ResetCursorOnFinish))
             ' The tree is cast to DataGridView to reach CellContentClick, so ContentTree has to
             ' derive from DataGridView.
             AddHandler CType(activityLogTree, DataGridView).CellContentClick, New System.Windows.Forms.DataGridViewCellEventHandler(AddressOf Me.OpenLinkCellFromReportGrid)

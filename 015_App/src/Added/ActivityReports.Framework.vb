@@ -239,7 +239,7 @@ Namespace ExportControls
 
     Public Delegate Sub __n0d2899dba67b451eb72eea80(ByVal sender As Object, ByVal e As BandEventArgs)
     Public Delegate Sub aAyyu(ByVal sender As Object, ByVal e As ExportEventArgs)
-    Public Delegate Sub __nb342c0b3baaec8fc22541b21(ByVal sender As Object, ByVal e As TreeGridControls.__nd52bcce7f493f4b76010beba)
+    Public Delegate Sub TreeFinishedHandler(ByVal sender As Object, ByVal e As TreeGridControls.__nd52bcce7f493f4b76010beba)
 
     ''' <summary>The tree column.</summary>
     Public Class __nf1ebf0eb3d154d7457e488a6
@@ -252,7 +252,7 @@ Namespace ExportControls
 
         Private expanding As __n0d2899dba67b451eb72eea80
         Private exporting As aAyyu
-        Private finished As __nb342c0b3baaec8fc22541b21
+        Private finished As TreeFinishedHandler
 
         Public Sub __nc1d088199a635254ca8b19b4(ByVal handler As __n0d2899dba67b451eb72eea80)
             expanding = handler
@@ -262,7 +262,7 @@ Namespace ExportControls
             exporting = handler
         End Sub
 
-        Public Sub __n08451c71e8e99132c5c749bc(ByVal handler As __nb342c0b3baaec8fc22541b21)
+        Public Sub __n08451c71e8e99132c5c749bc(ByVal handler As TreeFinishedHandler)
             finished = handler
         End Sub
 
