@@ -237,7 +237,7 @@ Namespace ExportControls
         Inherits EventArgs
     End Class
 
-    Public Delegate Sub __n0d2899dba67b451eb72eea80(ByVal sender As Object, ByVal e As BandEventArgs)
+    Public Delegate Sub BandExpandingHandler(ByVal sender As Object, ByVal e As BandEventArgs)
     Public Delegate Sub aAyyu(ByVal sender As Object, ByVal e As ExportEventArgs)
     Public Delegate Sub TreeFinishedHandler(ByVal sender As Object, ByVal e As TreeGridControls.__nd52bcce7f493f4b76010beba)
 
@@ -250,11 +250,11 @@ Namespace ExportControls
     Public Class ContentTree
         Inherits Pelvera.DMS.Controls.TreeGridView
 
-        Private expanding As __n0d2899dba67b451eb72eea80
+        Private expanding As BandExpandingHandler
         Private exporting As aAyyu
         Private finished As TreeFinishedHandler
 
-        Public Sub __nc1d088199a635254ca8b19b4(ByVal handler As __n0d2899dba67b451eb72eea80)
+        Public Sub __nc1d088199a635254ca8b19b4(ByVal handler As BandExpandingHandler)
             expanding = handler
         End Sub
 
