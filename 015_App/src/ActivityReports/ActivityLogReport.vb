@@ -303,7 +303,7 @@ Namespace ActivityReports
                     ' its header, and a link column cwn is added. Without it the header is just
                     ' cwo.
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        Dim nameColumn As New ExportControls.__nf1ebf0eb3d154d7457e488a6()
+                        Dim nameColumn As New ExportControls.TreeColumn()
                         nameColumn.Name = ReportStrings.cwo()
                         nameColumn.HeaderText = ReportStrings.des()
                         nameColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
@@ -322,7 +322,7 @@ Namespace ActivityReports
 
                         treeGrid.Columns.Add(ReportStrings.dex(), ReportStrings.dex())
                     Else
-                        Dim nameColumn As New ExportControls.__nf1ebf0eb3d154d7457e488a6()
+                        Dim nameColumn As New ExportControls.TreeColumn()
                         nameColumn.Name = ReportStrings.cwo()
                         nameColumn.HeaderText = ReportStrings.cwo()
                         nameColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells

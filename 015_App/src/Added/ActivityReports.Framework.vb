@@ -242,7 +242,7 @@ Namespace ExportControls
     Public Delegate Sub TreeFinishedHandler(ByVal sender As Object, ByVal e As TreeGridControls.__nd52bcce7f493f4b76010beba)
 
     ''' <summary>The tree column.</summary>
-    Public Class __nf1ebf0eb3d154d7457e488a6
+    Public Class TreeColumn
         Inherits Pelvera.DMS.Controls.TreeGridColumn
     End Class
 
