@@ -238,7 +238,7 @@ Partial Public Class ActivityLogReport
     Private Sub IgnoreExportEvent(ByVal sender As Object, ByVal e As ExportEventArgs)
 
     End Sub
-    Private Sub ResetCursorOnFinish(ByVal sender As Object, ByVal e As TreeGridControls.__nd52bcce7f493f4b76010beba)
+    Private Sub ResetCursorOnFinish(ByVal sender As Object, ByVal e As TreeGridControls.TreeFinishedEventArgs)
 
         Cursor.Current = Cursors.Default
 

@@ -239,7 +239,7 @@ Namespace ExportControls
 
     Public Delegate Sub BandExpandingHandler(ByVal sender As Object, ByVal e As BandEventArgs)
     Public Delegate Sub aAyyu(ByVal sender As Object, ByVal e As ExportEventArgs)
-    Public Delegate Sub TreeFinishedHandler(ByVal sender As Object, ByVal e As TreeGridControls.__nd52bcce7f493f4b76010beba)
+    Public Delegate Sub TreeFinishedHandler(ByVal sender As Object, ByVal e As TreeGridControls.TreeFinishedEventArgs)
 
     ''' <summary>The tree column.</summary>
     Public Class TreeColumn
@@ -285,7 +285,7 @@ Namespace ExportControls
 End Namespace
 
 Namespace TreeGridControls
-    Public Class __nd52bcce7f493f4b76010beba
+    Public Class TreeFinishedEventArgs
         Inherits EventArgs
     End Class
 End Namespace
