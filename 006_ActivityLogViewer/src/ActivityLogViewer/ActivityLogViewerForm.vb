@@ -546,7 +546,7 @@ Partial Public Class ActivityLogViewerForm
                 ' The second call runs only when the first returns True for the entry's log path;
                 ' other entries remain.
                 If AppSession.__n4b99718d62842849ef262dba(System.IO.Path.Combine(AppSession.__n9115f93dbfa2218ae505377e(), CStr(logRow(Resources2.ags()))), False) Then
-                    AppSession.__nb832d44a7fb1dd0b07d8c728(taskNameValue, startedAt, table, logRow)
+                    AppSession.RemoveHistoryEntry(taskNameValue, startedAt, table, logRow)
                 End If
 
                 processed += 1

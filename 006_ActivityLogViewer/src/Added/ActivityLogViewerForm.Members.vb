@@ -62,7 +62,7 @@ Namespace Core
         End Function
 
         ''' <summary>Removes the run's entry from the import history and writes the history back.</summary>
-        Public Shared Sub __nb832d44a7fb1dd0b07d8c728(ByVal taskName As String, ByVal startedAt As Date, ByVal table As DataTable, ByVal row As DataRow)
+        Public Shared Sub RemoveHistoryEntry(ByVal taskName As String, ByVal startedAt As Date, ByVal table As DataTable, ByVal row As DataRow)
             row.Delete()
             table.AcceptChanges()
             If table.DataSet IsNot Nothing Then
@@ -152,7 +152,7 @@ Namespace ActivityLogViewer
                     If AppSession.__n4b99718d62842849ef262dba(gridRow.Tag.ToString(), False) Then
                         For Each logRow As DataRow In table.Select()
                             If CStr(logRow(Resources2.alm())) = taskNameValue AndAlso CDate(logRow(Resources2.agx())) = startedAt Then
-                                AppSession.__nb832d44a7fb1dd0b07d8c728(taskNameValue, startedAt, table, logRow)
+                                AppSession.RemoveHistoryEntry(taskNameValue, startedAt, table, logRow)
                             End If
                         Next
                         If LogGrid.InvokeRequired Then
