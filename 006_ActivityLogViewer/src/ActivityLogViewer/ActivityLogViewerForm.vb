@@ -478,7 +478,7 @@ Partial Public Class ActivityLogViewerForm
                 gridRow.CreateCells(LogGrid, taskNameValue, taskTypeValue, startedAt, finishedAt, IIf(elapsed.Days = 0, String.Format(Resources2.ahc(), elapsed.Hours, elapsed.Minutes, elapsed.Seconds), String.Format(Resources2.ahd(), elapsed.Days, elapsed.Hours, elapsed.Minutes, elapsed.Seconds)), statusText, logRow("SilentMode"))
                 ' Every row gets a Tag. UpdateRowDetails turns it into ActivityLogPath and fails
                 ' on a row without one.
-                gridRow.Tag = System.IO.Path.Combine(AppSession.__n9115f93dbfa2218ae505377e(), logRow(Resources2.ags()).ToString)
+                gridRow.Tag = System.IO.Path.Combine(AppSession.GetActivityLogFolder(), logRow(Resources2.ags()).ToString)
 
                 processedLogCount += 1
                 statusUpdater.OnProcessStatusUpdate(Resources2.agv(), CInt((processedLogCount / totalLogCount) * 100))
@@ -545,7 +545,7 @@ Partial Public Class ActivityLogViewerForm
 
                 ' The second call runs only when the first returns True for the entry's log path;
                 ' other entries remain.
-                If AppSession.__n4b99718d62842849ef262dba(System.IO.Path.Combine(AppSession.__n9115f93dbfa2218ae505377e(), CStr(logRow(Resources2.ags()))), False) Then
+                If AppSession.__n4b99718d62842849ef262dba(System.IO.Path.Combine(AppSession.GetActivityLogFolder(), CStr(logRow(Resources2.ags()))), False) Then
                     AppSession.RemoveHistoryEntry(taskNameValue, startedAt, table, logRow)
                 End If
 

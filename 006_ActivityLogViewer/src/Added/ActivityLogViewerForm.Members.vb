@@ -42,7 +42,7 @@ Namespace Core
         End Function
 
         ''' <summary>The folder that holds the runs' activity logs (GetTaskDataFolder).</summary>
-        Public Shared Function __n9115f93dbfa2218ae505377e() As String
+        Public Shared Function GetActivityLogFolder() As String
             Return GetTaskDataFolder()
         End Function
 
