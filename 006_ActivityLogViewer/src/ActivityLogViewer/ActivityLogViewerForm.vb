@@ -545,7 +545,7 @@ Partial Public Class ActivityLogViewerForm
 
                 ' The second call runs only when the first returns True for the entry's log path;
                 ' other entries remain.
-                If AppSession.__n4b99718d62842849ef262dba(System.IO.Path.Combine(AppSession.GetActivityLogFolder(), CStr(logRow(Resources2.ags()))), False) Then
+                If AppSession.DeleteActivityLog(System.IO.Path.Combine(AppSession.GetActivityLogFolder(), CStr(logRow(Resources2.ags()))), False) Then
                     AppSession.RemoveHistoryEntry(taskNameValue, startedAt, table, logRow)
                 End If
 

@@ -50,7 +50,7 @@ Namespace Core
         ''' Removes a run's activity log (a file or a folder). True when it is gone afterwards; a failure
         ''' returns False, or is thrown when throwOnError is True.
         ''' </summary>
-        Public Shared Function __n4b99718d62842849ef262dba(ByVal logPath As String, ByVal throwOnError As Boolean) As Boolean
+        Public Shared Function DeleteActivityLog(ByVal logPath As String, ByVal throwOnError As Boolean) As Boolean
             Try
                 If Directory.Exists(logPath) Then Directory.Delete(logPath, True)
                 If File.Exists(logPath) Then File.Delete(logPath)
@@ -149,7 +149,7 @@ Namespace ActivityLogViewer
                     If gridRow.Tag Is Nothing Then Continue For
                     Dim taskNameValue As String = CStr(gridRow.Cells("TaskNameColumn").Value)
                     Dim startedAt As Date = CDate(gridRow.Cells("StartTimeColumn").Value)
-                    If AppSession.__n4b99718d62842849ef262dba(gridRow.Tag.ToString(), False) Then
+                    If AppSession.DeleteActivityLog(gridRow.Tag.ToString(), False) Then
                         For Each logRow As DataRow In table.Select()
                             If CStr(logRow(Resources2.alm())) = taskNameValue AndAlso CDate(logRow(Resources2.agx())) = startedAt Then
                                 AppSession.RemoveHistoryEntry(taskNameValue, startedAt, table, logRow)
