@@ -395,9 +395,9 @@ Partial Public Class ActivityLogViewerForm
             session = New AppSession
             'Remember the SilentMode state between different runs.
             If UnlockCheckBox.Enabled = True Then
-                session.__n3fcb1812c51c0027b475cedc(UnlockCheckBox.Checked)
+                session.SetSilentMode(UnlockCheckBox.Checked)
             Else
-                session.__n3fcb1812c51c0027b475cedc(True)
+                session.SetSilentMode(True)
             End If
             session.Persist()
         Catch ex As Exception

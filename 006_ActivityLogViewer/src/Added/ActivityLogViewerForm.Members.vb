@@ -22,7 +22,7 @@ Namespace Core
         End Function
 
         ''' <summary>Sets the SilentMode setting; Persist stores it.</summary>
-        Public Sub __n3fcb1812c51c0027b475cedc(ByVal silentMode As Boolean)
+        Public Sub SetSilentMode(ByVal silentMode As Boolean)
             _silentMode = silentMode
         End Sub
 
