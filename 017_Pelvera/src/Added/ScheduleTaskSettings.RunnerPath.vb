@@ -5,7 +5,7 @@ Namespace Pelvera.Windows.Application.Schedule
 
 Partial Public Class ScheduleTaskSettings
 
-    Public Shared Sub __n02c417124d8d019ed1042cf5(ByVal filePath As String)
+    Public Shared Sub SetTaskFilePath(ByVal filePath As String)
         SetFilePath(filePath)
     End Sub
 

@@ -656,7 +656,7 @@ Namespace ExportWizard
 
 #Region " Private member functions "
         Private Sub SetDefaults()
-            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.__n02c417124d8d019ed1042cf5(System.Windows.Forms.Application.StartupPath & _
+            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.SetTaskFilePath(System.Windows.Forms.Application.StartupPath & _
                                                                                               Strings2.dqg())
             ' Set the default values for the schedule task
             Me.ScheduledRunRadio.Checked = False
@@ -900,7 +900,7 @@ Namespace ExportWizard
 
         Private Sub SaveSchedule()
             currentTask.ScheduleSettings.ScheduleTaskName = currentTask.PF7lmZ()
-            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.__n02c417124d8d019ed1042cf5(System.Windows.Forms.Application.StartupPath & _
+            Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.SetTaskFilePath(System.Windows.Forms.Application.StartupPath & _
                                                                                               Strings2.dqg())
 
             currentTask.ScheduleSettings.EnableSchedule = Me.ScheduledRunRadio.Checked
