@@ -103,7 +103,7 @@ Namespace ActivityReports
             AddHandler contentGrid.CellContentClick, New System.Windows.Forms.DataGridViewCellEventHandler(AddressOf Me.OpenLinkCellOnClick)
             AddHandler contentGrid.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OpenLinkOnEnterKey)
             activityLogTree = CType(activityLogPage.ContentTreeView, ExportControls.ContentTree)
-            activityLogTree.__nc1d088199a635254ca8b19b4(New ExportControls.BandExpandingHandler(AddressOf Me.StartReportOnBandChange))
+            activityLogTree.SetExpandingHandler(New ExportControls.BandExpandingHandler(AddressOf Me.StartReportOnBandChange))
             activityLogTree.gcZYf(New ExportControls.aAyyu(AddressOf Me.IgnoreExportEvent))
             activityLogTree.__n08451c71e8e99132c5c749bc(New ExportControls.TreeFinishedHandler(AddressOf Me.ResetCursorOnFinish))
             ' The tree is cast to DataGridView to reach CellContentClick, so ContentTree has to

@@ -254,7 +254,7 @@ Namespace ExportControls
         Private exporting As aAyyu
         Private finished As TreeFinishedHandler
 
-        Public Sub __nc1d088199a635254ca8b19b4(ByVal handler As BandExpandingHandler)
+        Public Sub SetExpandingHandler(ByVal handler As BandExpandingHandler)
             expanding = handler
         End Sub
 
