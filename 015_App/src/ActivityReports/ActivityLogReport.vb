@@ -105,7 +105,7 @@ Namespace ActivityReports
             activityLogTree = CType(activityLogPage.ContentTreeView, ExportControls.ContentTree)
             activityLogTree.SetExpandingHandler(New ExportControls.BandExpandingHandler(AddressOf Me.StartReportOnBandChange))
             activityLogTree.gcZYf(New ExportControls.aAyyu(AddressOf Me.IgnoreExportEvent))
-            activityLogTree.__n08451c71e8e99132c5c749bc(New ExportControls.TreeFinishedHandler(AddressOf Me.ResetCursorOnFinish))
+            activityLogTree.SetFinishedHandler(New ExportControls.TreeFinishedHandler(AddressOf Me.ResetCursorOnFinish))
             ' The tree is cast to DataGridView to reach CellContentClick, so ContentTree has to
             ' derive from DataGridView.
             AddHandler CType(activityLogTree, DataGridView).CellContentClick, New System.Windows.Forms.DataGridViewCellEventHandler(AddressOf Me.OpenLinkCellFromReportGrid)

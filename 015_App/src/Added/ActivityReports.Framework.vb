@@ -262,7 +262,7 @@ Namespace ExportControls
             exporting = handler
         End Sub
 
-        Public Sub __n08451c71e8e99132c5c749bc(ByVal handler As TreeFinishedHandler)
+        Public Sub SetFinishedHandler(ByVal handler As TreeFinishedHandler)
             finished = handler
         End Sub
 
