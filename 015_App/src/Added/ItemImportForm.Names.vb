@@ -436,7 +436,7 @@ Public NotInheritable Class AppConfiguration
 
 End Class
 
-Namespace __nb8ba5f829a2381c1265c2bf9
+Namespace PathHelpers
 
     ''' <summary>A folder path in its full form without a trailing separator (the items editor compares a typed path with it).</summary>
     Public NotInheritable Class UrlHelper

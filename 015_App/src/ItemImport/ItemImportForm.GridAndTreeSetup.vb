@@ -477,7 +477,7 @@ Partial Public Class ItemImportForm
             ' Rows are queued only when the destination already equals its normalized form,
             ' compared case-insensitively with the invariant culture. Otherwise the user gets a
             ' message and nothing is queued.
-            If String.Compare(destinationURL, __nb8ba5f829a2381c1265c2bf9.UrlHelper.NormalizePath(destinationURL), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+            If String.Compare(destinationURL, PathHelpers.UrlHelper.NormalizePath(destinationURL), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                 Dim row As DataGridViewRow
                 For Each row In ItemsToImportGrid.Rows
                     If Not DBNull.Value.Equals(row.Cells(StringTable.DecodeAt96110Len50()).Value) AndAlso Convert.ToBoolean(row.Cells(StringTable.DecodeAt96110Len50()).Value) Then
