@@ -350,7 +350,7 @@ Partial Public Class ActivityLogViewerForm
 
                     'Load the SilentMode setting between different runs of the program.
                     If UnlockCheckBox.Enabled = True Then
-                        UnlockCheckBox.Checked = session.WZZEx()
+                        UnlockCheckBox.Checked = session.GetSilentMode()
                     End If
                 Catch ex As Exception
                     Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.Ў(), Resources2.afa(), ex.Message)

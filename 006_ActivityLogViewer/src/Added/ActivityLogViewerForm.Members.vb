@@ -15,7 +15,7 @@ Namespace Core
         End Function
 
         ''' <summary>The stored SilentMode setting (True when none is stored).</summary>
-        Public Function WZZEx() As Boolean
+        Public Function GetSilentMode() As Boolean
             Dim text As String = If(File.Exists(SilentModeFile()), File.ReadAllText(SilentModeFile()).Trim(), "")
             If Not Boolean.TryParse(text, _silentMode) Then _silentMode = True
             Return _silentMode
