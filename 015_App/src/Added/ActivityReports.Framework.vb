@@ -238,7 +238,7 @@ Namespace ExportControls
     End Class
 
     Public Delegate Sub BandExpandingHandler(ByVal sender As Object, ByVal e As BandEventArgs)
-    Public Delegate Sub aAyyu(ByVal sender As Object, ByVal e As ExportEventArgs)
+    Public Delegate Sub ExportHookHandler(ByVal sender As Object, ByVal e As ExportEventArgs)
     Public Delegate Sub TreeFinishedHandler(ByVal sender As Object, ByVal e As TreeGridControls.TreeFinishedEventArgs)
 
     ''' <summary>The tree column.</summary>
@@ -251,14 +251,14 @@ Namespace ExportControls
         Inherits Pelvera.DMS.Controls.TreeGridView
 
         Private expanding As BandExpandingHandler
-        Private exporting As aAyyu
+        Private exporting As ExportHookHandler
         Private finished As TreeFinishedHandler
 
         Public Sub SetExpandingHandler(ByVal handler As BandExpandingHandler)
             expanding = handler
         End Sub
 
-        Public Sub gcZYf(ByVal handler As aAyyu)
+        Public Sub gcZYf(ByVal handler As ExportHookHandler)
             exporting = handler
         End Sub
 
