@@ -104,7 +104,7 @@ Namespace ActivityReports
             AddHandler contentGrid.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OpenLinkOnEnterKey)
             activityLogTree = CType(activityLogPage.ContentTreeView, ExportControls.ContentTree)
             activityLogTree.SetExpandingHandler(New ExportControls.BandExpandingHandler(AddressOf Me.StartReportOnBandChange))
-            activityLogTree.gcZYf(New ExportControls.ExportHookHandler(AddressOf Me.IgnoreExportEvent))
+            activityLogTree.SetExportHandler(New ExportControls.ExportHookHandler(AddressOf Me.IgnoreExportEvent))
             activityLogTree.SetFinishedHandler(New ExportControls.TreeFinishedHandler(AddressOf Me.ResetCursorOnFinish))
             ' The tree is cast to DataGridView to reach CellContentClick, so ContentTree has to
             ' derive from DataGridView.

@@ -258,7 +258,7 @@ Namespace ExportControls
             expanding = handler
         End Sub
 
-        Public Sub gcZYf(ByVal handler As ExportHookHandler)
+        Public Sub SetExportHandler(ByVal handler As ExportHookHandler)
             exporting = handler
         End Sub
 
