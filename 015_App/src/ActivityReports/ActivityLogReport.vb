@@ -296,7 +296,7 @@ Namespace ActivityReports
                     AppEnvironment.NativeHandles.Sz1ySZ(treeGrid)
                     ' Tree rows are cleared before the columns so no row is left pointing at a
                     ' removed column.
-                    treeGrid.nbFto().Clear()
+                    treeGrid.GetTreeRows().Clear()
                     treeGrid.Columns.Clear()
 
                     ' With physical export the first column keeps the name cwo but shows des as

@@ -266,7 +266,7 @@ Namespace ExportControls
             finished = handler
         End Sub
 
-        Public Function nbFto() As Pelvera.DMS.Controls.TreeRowCollection
+        Public Function GetTreeRows() As Pelvera.DMS.Controls.TreeRowCollection
             Return ChildRows()
         End Function
 
