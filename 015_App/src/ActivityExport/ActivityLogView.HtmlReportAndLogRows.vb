@@ -168,7 +168,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
 #Region "Data Reading Methods"
     ''' <summary>
     ''' Reads two counts and the log rows from the Access file at ActivityLogPath, then renders the
-    ''' settings summary into euMNK.
+    ''' settings summary into reportBrowser.
     ''' </summary>
     Private Sub LoadActivityLog()
         Dim activityInfocDBConnection As OleDbConnection = Nothing
@@ -205,7 +205,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             If noSplitterColumnsCount > 0 Then
                 WriteLogRows(dataReader, noSplitterColumnsCount, totalCount)
             Else
-                euMNK.DocumentText = StringResources.con()
+                reportBrowser.DocumentText = StringResources.con()
             End If
 
         Catch ex As Exception
@@ -300,7 +300,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
             WriteDocumentEnd()
 
             If Not activityFileHtml Is Nothing Then
-                euMNK.DocumentText = activityFileHtml.ToString
+                reportBrowser.DocumentText = activityFileHtml.ToString
             End If
         Catch ex As Exception
             Logging.LogProvider.GetErrorLogWriter().WriteToLog(StringResources.coe(), StringResources.cog(), ex.Message)

@@ -176,7 +176,7 @@ Namespace ActivityReports
                 xmlDocument = New System.Xml.XmlDocument()
                 xmlDocument.Load(ActivityLogPath & ReportStrings.cwh)
                 If Dlrqs.Checked = True Then
-                    euMNK.Visible = True
+                    reportBrowser.Visible = True
                     BuildReportFromDatabase()
                 End If
                 If ExportOptions.FileOptions.ExportPhysicalFile = False And dr1 IsNot Nothing Then

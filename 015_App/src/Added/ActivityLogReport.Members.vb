@@ -270,7 +270,7 @@ Namespace ActivityReports
                 Return CType(reportPage.ContentView, WebBrowser)
             End Get
         End Property
-        Private ReadOnly Property euMNK As Control
+        Private ReadOnly Property reportBrowser As Control
             Get
                 Return wbActivityDetails
             End Get

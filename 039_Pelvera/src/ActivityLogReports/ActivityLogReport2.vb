@@ -125,7 +125,7 @@ Partial Public Class ActivityLogReport2
             End If
         End Try
         If Dlrqs.Checked Then
-            euMNK.Visible = True
+            reportBrowser.Visible = True
         End If
         Dim i As Long, j As Long
         i = 0
