@@ -84,8 +84,8 @@ Namespace AdvancedSearchRuleWizard
                 Return
             End If
             Dim url As String = URLTextBox.Text.Trim()
-            taskSettings.lqsFS.AddRow(url, url, resolvedDestinationPath, App.Strings.StringTable.DecodeAt48654Len42(), 0, String.Empty)
-            ItemsToImportGrid.DataSource = taskSettings.lqsFS.ContentTable
+            taskSettings.BatchItems.AddRow(url, url, resolvedDestinationPath, App.Strings.StringTable.DecodeAt48654Len42(), 0, String.Empty)
+            ItemsToImportGrid.DataSource = taskSettings.BatchItems.ContentTable
         End Sub
 
     End Class

@@ -292,7 +292,7 @@ Friend Module ItemImportFormNames
     End Function
 
     ' The older batch page's names for the task's items and their reader.
-    <Extension()> Public Function lqsFS(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+    <Extension()> Public Function BatchItems(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
 

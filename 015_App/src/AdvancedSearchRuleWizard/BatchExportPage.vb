@@ -93,7 +93,7 @@ Friend Class BatchExportPage
                 URLTextBox.Tag = ""
                 URLTextBox.Focus()
                 URLOption.Checked = True
-                ItemsToImportGrid.DataSource = taskSettings.lqsFS.ContentTable
+                ItemsToImportGrid.DataSource = taskSettings.BatchItems.ContentTable
             Else
                 BatchOption.Checked = True
                 Try
@@ -225,7 +225,7 @@ Friend Class BatchExportPage
                 taskSettings.SourceSite.URL = CType(URLTextBox.Tag, String)
                 taskSettings.SearchOptions.SearchBy = CoreObjects.Model.SearchOptions.SearchOptionsType.Live '1=Live
                 ' Commits pending deletes so the saved table has no rows marked deleted.
-                taskSettings.lqsFS.ContentTable.AcceptChanges()
+                taskSettings.BatchItems.ContentTable.AcceptChanges()
             End If
         Catch ex As Exception
             LogProvider.GetInstance().WriteToLog("BasicSearchDefinitionView", "Failed to Save objects. Error :", ex.Message)
@@ -398,7 +398,7 @@ Friend Class BatchExportPage
         Try
             statusUpdater.SetStatusHeading(CommonLanguageConstants.ClearTask)
             statusUpdater.SetBusyStatus(True)
-            contentTable = taskSettings.lqsFS.ContentTable
+            contentTable = taskSettings.BatchItems.ContentTable
             dataRows = contentTable.Rows
             totalRowCount = dataRows.Count
 
@@ -422,10 +422,10 @@ Friend Class BatchExportPage
             NativeMethods.LockWindowUpdate(IntPtr.Zero)
             statusUpdater.SetBusyStatus(False)
             contentTable = Nothing
-            ItemsToImportGrid.DataSource = taskSettings.lqsFS.ContentTable
+            ItemsToImportGrid.DataSource = taskSettings.BatchItems.ContentTable
             ' Commits the deletions so that rows marked deleted are removed from the table the
             ' grid is bound to.
-            taskSettings.lqsFS.ContentTable.AcceptChanges()
+            taskSettings.BatchItems.ContentTable.AcceptChanges()
         End Try
     End Sub
 
@@ -472,7 +472,7 @@ Friend Class BatchExportPage
 
             For Each row As DataGridViewRow In selectedRows
                 ' Each row is removed by the values of its first two cells.
-                taskSettings.lqsFS.RemoveQueryResultset(CType(row.Cells(0).Value, String), CType(row.Cells(1).Value, String))
+                taskSettings.BatchItems.RemoveQueryResultset(CType(row.Cells(0).Value, String), CType(row.Cells(1).Value, String))
             Next
             RemoveButton.Enabled = False
             RemoveAllButton.Enabled = (ItemsToImportGrid.Rows.Count() > 0)
@@ -482,8 +482,8 @@ Friend Class BatchExportPage
             NativeMethods.LockWindowUpdate(IntPtr.Zero)
             statusUpdater.SetBusyStatus(False)
             selectedRows = Nothing
-            ItemsToImportGrid.DataSource = taskSettings.lqsFS.ContentTable
-            taskSettings.lqsFS.ContentTable.AcceptChanges()
+            ItemsToImportGrid.DataSource = taskSettings.BatchItems.ContentTable
+            taskSettings.BatchItems.ContentTable.AcceptChanges()
         End Try
     End Sub
 
@@ -715,7 +715,7 @@ Friend Class BatchExportPage
     Private Sub BrowseForSelectItemsDialogButton_Click(sender As System.Object, e As System.EventArgs) Handles BrowseForSelectItemsDialogButton.Click
         If ItemsToImportGrid.Rows.Count > 0 Then
             ' Commits pending row changes before the edit dialog works on the same table.
-            taskSettings.lqsFS.ContentTable.AcceptChanges()
+            taskSettings.BatchItems.ContentTable.AcceptChanges()
         End If
         SelectDefinitionViewItems()
     End Sub
@@ -814,7 +814,7 @@ Friend Class BatchExportPage
         Me.Refresh()
         Cursor.Current = Cursors.WaitCursor
         ItemsToImportGrid.AutoGenerateColumns = False
-        ItemsToImportGrid.DataSource = taskSettings.lqsFS.ContentTable
+        ItemsToImportGrid.DataSource = taskSettings.BatchItems.ContentTable
         ' Sorts by the hidden SNo column. That column's sort mode is programmatic, so only code
         ' can sort it.
         ItemsToImportGrid.Sort(ItemsToImportGrid.Columns("SNo"), System.ComponentModel.ListSortDirection.Ascending)
@@ -858,7 +858,7 @@ Friend Class BatchExportPage
                 ' Checks that the grid is not disposed before rebinding it after the modal dialog
                 ' closes.
                 If (ItemsToImportGrid.IsDisposed = False) Then
-                    ItemsToImportGrid.DataSource = taskSettings.lqsFS.ContentTable
+                    ItemsToImportGrid.DataSource = taskSettings.BatchItems.ContentTable
                     RemoveAllButton.Enabled = (ItemsToImportGrid.Rows.Count() > 0)
                 End If
             End If
@@ -901,7 +901,7 @@ Friend Class BatchExportPage
 
     Private Sub EditButton_Click(sender As System.Object, e As System.EventArgs) Handles EditButton.Click
         If ItemsToImportGrid.Rows.Count > 0 Then
-            taskSettings.lqsFS.ContentTable.AcceptChanges()
+            taskSettings.BatchItems.ContentTable.AcceptChanges()
         End If
         SelectDefinitionViewItems()
     End Sub
