@@ -551,7 +551,7 @@ Public Class BatchSourcePage
     Private Sub OpenyourfilenowWizard_Click(SampleFile As AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase)
         Dim csvTemplateFile As FileStream = Nothing
         Dim csvReadFile As Stream = Nothing
-        Dim csvIW As BinaryWriter = Nothing
+        Dim sampleWriter As BinaryWriter = Nothing
         Try
             If Not Directory.Exists(AppEnvironment.AppPaths.SamplesDirectory) Then
                 Directory.CreateDirectory(AppEnvironment.AppPaths.SamplesDirectory)
@@ -565,15 +565,15 @@ Public Class BatchSourcePage
                 csvReadFile = Assembly.GetExecutingAssembly().GetManifestResourceStream(My.Resources.CSVBatchFile)
                 csvTemplateFile = New FileStream(AppEnvironment.AppPaths.SamplesDirectory & My.Resources.CSVBatchFileName, FileMode.Create, FileAccess.ReadWrite)
             End If
-            csvIW = New BinaryWriter(csvTemplateFile)
-            If (Not (csvIW Is Nothing)) Then
+            sampleWriter = New BinaryWriter(csvTemplateFile)
+            If (Not (sampleWriter Is Nothing)) Then
                 ' A VB array bound of 4096 gives 4097 bytes. Only the streamRead bytes from each
                 ' read are written.
                 Dim streamBuffer(4096) As Byte
                 Dim streamRead As Integer = csvReadFile.Read(streamBuffer, 0, streamBuffer.Length)
 
                 While (streamRead > 0)
-                    csvIW.Write(streamBuffer, 0, streamRead)
+                    sampleWriter.Write(streamBuffer, 0, streamRead)
                     Array.Clear(streamBuffer, 0, streamBuffer.Length)
                     streamRead = csvReadFile.Read(streamBuffer, 0, streamBuffer.Length)
                 End While
@@ -583,10 +583,10 @@ Public Class BatchSourcePage
         Finally
             ' The writer is flushed before its file stream is closed, so the sample is complete
             ' before it is opened below.
-            If (Not (csvIW Is Nothing)) Then
-                csvIW.Flush()
-                csvIW.Close()
-                csvIW = Nothing
+            If (Not (sampleWriter Is Nothing)) Then
+                sampleWriter.Flush()
+                sampleWriter.Close()
+                sampleWriter = Nothing
             End If
             If (Not (csvTemplateFile Is Nothing)) Then
                 csvTemplateFile.Close()
