@@ -15,7 +15,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' </summary>
             Private acf As SoapRequestManager.ListItemCollectorCache
 
-            Private EpQHT As IListItemCollectRequest
+            Private _collectRequest As IListItemCollectRequest
             Private acg As HttpRequestManager
             Private ach As ListManagement.Lists
             Private aci As ViewManagement.Views
@@ -132,8 +132,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             If collectState.csj.ViewQuery.DatesInUTC Then
                                 adl = adl & "<DateInUtc>TRUE</DateInUtc>"
                             End If
-                            ' Scope is only set when EpQHT has no view GUID.
-                            If Me.EpQHT.ViewGuid.Equals(Guid.Empty) Then
+                            ' Scope is only set when _collectRequest has no view GUID.
+                            If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
                                 If collectState.csj.ViewQuery.RecursiveScope Then
                                     adl = adl & "<ViewAttributes Scope=""Recursive"" />"
                                 Else
@@ -450,7 +450,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' is set to False.
             ''' </summary>
             Private Sub SendCollectListItemRequest()
-                Me.EpQHT.OnPrepareCollect()
+                Me._collectRequest.OnPrepareCollect()
                 Try
                     ' The batch replaces the view fields before the cancel check. An empty FieldBatches
                     ' throws here and goes to the general handler.
@@ -459,12 +459,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me.CancelCollect()
                         Return
                     End If
-                    If Me.EpQHT.ViewGuid.Equals(Guid.Empty) Then
+                    If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
                         ' Requests 50 rows per call. Without a view GUID the view name is passed
                         ' as Nothing.
-                        Me.ach.GetListItemsAsync(Me.EpQHT.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me.acm, Nothing)
+                        Me.ach.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me.acm, Nothing)
                     Else
-                        Me.ach.GetListItemsAsync(Me.EpQHT.ListGuid.ToString(), Me.EpQHT.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me.acm, Nothing)
+                        Me.ach.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me.acm, Nothing)
                     End If
                 Catch exWebErr As System.Net.WebException
                     ' A WebException at this point is logged together with its status, the item

@@ -9,7 +9,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Partial Private Class SearchListItemCollector
 
-            Private EpQHT As ISearchCollectRequest
+            Private _collectRequest As ISearchCollectRequest
             Private adx As HttpRequestManager
             Private attachedSearchService As QueryService
             Private aee As XmlNodeList
@@ -105,7 +105,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me._retryCount += 1
                         Me.aeo()
                     ElseIf result.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException") Then
-                        Me.EpQHT.SearchQuery.ErrorMessage = ("Property doesn't exist or is used in a manner inconsistent with schema settings.")
+                        Me._collectRequest.SearchQuery.ErrorMessage = ("Property doesn't exist or is used in a manner inconsistent with schema settings.")
                         Me._retryCount = 0
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
                     ElseIf result.Contains("ERROR_NO_RESULTS_FOUND") Then
@@ -119,7 +119,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me.ctTJP.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
                         Dim errorNodes As XmlNodeList = Me.ctTJP.GetElementsByTagName("DebugErrorMessage")
                         If errorNodes.Count > 0 Then
-                            Me.EpQHT.SearchQuery.ErrorMessage = (errorNodes(0).InnerText)
+                            Me._collectRequest.SearchQuery.ErrorMessage = (errorNodes(0).InnerText)
                         End If
                         Me.aei.Set()
                         Return
@@ -136,7 +136,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                         Me.ael += 1
                         If Me.ael < 5 Then
-                            Me.aem(Me.EpQHT)
+                            Me.aem(Me._collectRequest)
                             Return
                         Else
                             Me.aei.Set()
@@ -158,7 +158,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me.aej = Me.ctTJP.GetElementsByTagName("Properties")
                             Me.aee = Me.ctTJP.GetElementsByTagName("TotalAvailable")
                             Me._totalAvailable = 0
-                            Me.EpQHT.SearchQuery.Count = CStr(0)
+                            Me._collectRequest.SearchQuery.Count = CStr(0)
                             If Not (Me.aee Is Nothing) Then
                                 ' Each TotalAvailable node overwrites the count, so the last
                                 ' numeric one wins. A non-numeric node is logged and leaves the
@@ -166,7 +166,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 For Each Me._countNode In Me.aee
                                     Try
                                         Me._totalAvailable = CLng(Me._countNode.InnerText)
-                                        Me.EpQHT.SearchQuery.Count = CStr(Me._totalAvailable)
+                                        Me._collectRequest.SearchQuery.Count = CStr(Me._totalAvailable)
                                     Catch ex As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Processing count node list", ex.Message)
                                     End Try
@@ -273,7 +273,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     ' Every hit carries the total hit count, not its own position.
                                     searchResult.ItemCount = Me._totalAvailable
                                     ''Fire collect event
-                                    Me.EpQHT.OnCollect(searchResult)
+                                    Me._collectRequest.OnCollect(searchResult)
 
                                 Catch ex As Exception
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Processing search responses", ex.Message)

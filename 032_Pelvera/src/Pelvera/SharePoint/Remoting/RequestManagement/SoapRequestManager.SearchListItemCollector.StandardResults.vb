@@ -36,7 +36,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             'Added to handle invalid managed property exception in search baed backup/restore UI enhancements
                             isMatch = searchResult.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException")
                             If isMatch Then
-                                Me.EpQHT.SearchQuery.ErrorMessage = "Property doesn't exist or is used in a manner inconsistent with schema settings."
+                                Me._collectRequest.SearchQuery.ErrorMessage = "Property doesn't exist or is used in a manner inconsistent with schema settings."
                                 Me._retryCount = 0
                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                             Else
@@ -63,7 +63,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     If isMatch Then
                                         ' Only the first DebugErrorMessage is kept. With none,
                                         ' ErrorMessage is left unchanged.
-                                        Me.EpQHT.SearchQuery.ErrorMessage = debugMessages(0).InnerText
+                                        Me._collectRequest.SearchQuery.ErrorMessage = debugMessages(0).InnerText
                                     End If
 
                                     Me.aei.[Set]()
@@ -90,7 +90,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                     isMatch = Me.ael < 5
                                     If isMatch Then
-                                        Me.aem(Me.EpQHT)
+                                        Me.aem(Me._collectRequest)
                                         Return
                                     End If
 
@@ -122,14 +122,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' number wins. One that fails to parse is logged and the earlier value
                             ' is kept.
                             Me._totalAvailable = 0
-                            Me.EpQHT.SearchQuery.Count = CStr(0)
+                            Me._collectRequest.SearchQuery.Count = CStr(0)
                             isMatch = (Not (Me.aee) Is Nothing)
                             If isMatch Then
                                 For Each countNode As XmlNode In Me.aee
                                     Me._countNode = countNode
                                     Try
                                         Me._totalAvailable = CLng(Me._countNode.InnerText)
-                                        Me.EpQHT.SearchQuery.Count = CStr(Me._totalAvailable)
+                                        Me._collectRequest.SearchQuery.Count = CStr(Me._totalAvailable)
 
                                     Catch ex As Exception
                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Processing count node list", ex.Message)
@@ -255,7 +255,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     ' Every hit carries the same total from TotalAvailable, not a
                                     ' per-hit count.
                                     result.ItemCount = Me._totalAvailable
-                                    Me.EpQHT.OnCollect(result)
+                                    Me._collectRequest.OnCollect(result)
 
                                 Catch ex As Exception
                                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Loading search results into dictionary", ex.Message)

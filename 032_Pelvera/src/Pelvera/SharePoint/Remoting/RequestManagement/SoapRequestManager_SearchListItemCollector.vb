@@ -51,8 +51,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.managedPropertyIdVsNames = New Dictionary(Of String, String)
                 Me.searchCompleted = New AutoResetEvent(False)
                 ' SoapRequestManager.SearchListItemCollector.QueryCompletion/.StandardResults.vb read the same request, manager, signal and property
-                ' table as EpQHT, adx, aei and aek.
-                Me.EpQHT = collectRequest
+                ' table as _collectRequest, adx, aei and aek.
+                Me._collectRequest = collectRequest
                 Me.adx = requestManager
                 Me.aei = Me.searchCompleted
                 Me.aek = Me.managedPropertyIdVsNames
