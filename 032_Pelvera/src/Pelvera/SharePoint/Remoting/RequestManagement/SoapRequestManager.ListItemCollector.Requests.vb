@@ -21,7 +21,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private aci As ViewManagement.Views
 
             Private ack As XmlDocument
-            Private ctTJP As XmlDocument
+            Private _resultDocument As XmlDocument
             Private acl As XmlDocument
             Private F6Jg9 As Object
 
@@ -94,7 +94,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 reuseParentSchema = False
                 Me.ack = New XmlDocument
                 Me.acm = ack.CreateElement("QueryOptions")
-                Me.ctTJP = New XmlDocument
+                Me._resultDocument = New XmlDocument
                 Me.acl = New XmlDocument
                 Me.acl.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
                 Me.acn = Me.acl.CreateElement("ResultItems")

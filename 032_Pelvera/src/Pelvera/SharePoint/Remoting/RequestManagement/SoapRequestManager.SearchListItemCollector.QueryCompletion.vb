@@ -19,7 +19,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private vedGhZ As Long
             Private aei As AutoResetEvent
             Private _retryCount As Integer
-            Private ctTJP As XmlDocument
+            Private _resultDocument As XmlDocument
             Private aej As XmlNodeList
             Private aek As Dictionary(Of String, String)
             Private ael As Integer
@@ -115,9 +115,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' The declaration is prepended because the response string is loaded as a
                         ' whole document. If result is not well-formed XML, LoadXml throws and the
                         ' outer Catch sets aei.
-                        Me.ctTJP = New XmlDocument
-                        Me.ctTJP.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
-                        Dim errorNodes As XmlNodeList = Me.ctTJP.GetElementsByTagName("DebugErrorMessage")
+                        Me._resultDocument = New XmlDocument
+                        Me._resultDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
+                        Dim errorNodes As XmlNodeList = Me._resultDocument.GetElementsByTagName("DebugErrorMessage")
                         If errorNodes.Count > 0 Then
                             Me._collectRequest.SearchQuery.ErrorMessage = (errorNodes(0).InnerText)
                         End If
@@ -151,12 +151,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                         Try
                             Me.aej = Nothing
-                            Me.ctTJP = New XmlDocument
+                            Me._resultDocument = New XmlDocument
                             ' If LoadXml throws, aej stays Nothing, so the hit loop below does not
                             ' run on the list of an earlier call.
-                            Me.ctTJP.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
-                            Me.aej = Me.ctTJP.GetElementsByTagName("Properties")
-                            Me.aee = Me.ctTJP.GetElementsByTagName("TotalAvailable")
+                            Me._resultDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
+                            Me.aej = Me._resultDocument.GetElementsByTagName("Properties")
+                            Me.aee = Me._resultDocument.GetElementsByTagName("TotalAvailable")
                             Me._totalAvailable = 0
                             Me._collectRequest.SearchQuery.Count = CStr(0)
                             If Not (Me.aee Is Nothing) Then

@@ -51,14 +51,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 isMatch = searchResult.Contains("ERROR_NO_RESPONSE")
                                 If isMatch Then
-                                    Me.ctTJP = New System.Xml.XmlDocument()
+                                    Me._resultDocument = New System.Xml.XmlDocument()
                                     ' With no resolver, DTDs or entities referenced by the reply
                                     ' are not fetched while loading.
-                                    Me.ctTJP.XmlResolver = Nothing
+                                    Me._resultDocument.XmlResolver = Nothing
                                     ' The reply text is prefixed with an XML declaration before
                                     ' loading.
-                                    Me.ctTJP.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
-                                    Dim debugMessages As XmlNodeList = ctTJP.GetElementsByTagName("DebugErrorMessage")
+                                    Me._resultDocument.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
+                                    Dim debugMessages As XmlNodeList = _resultDocument.GetElementsByTagName("DebugErrorMessage")
                                     isMatch = debugMessages.Count > 0
                                     If isMatch Then
                                         ' Only the first DebugErrorMessage is kept. With none,
@@ -112,11 +112,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If isMatch Then
                         Try
                             Me.aej = Nothing
-                            Me.ctTJP = New System.Xml.XmlDocument()
-                            Me.ctTJP.XmlResolver = Nothing
-                            Me.ctTJP.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
-                            Me.aej = ctTJP.GetElementsByTagName("Properties")
-                            Me.aee = ctTJP.GetElementsByTagName("TotalAvailable")
+                            Me._resultDocument = New System.Xml.XmlDocument()
+                            Me._resultDocument.XmlResolver = Nothing
+                            Me._resultDocument.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
+                            Me.aej = _resultDocument.GetElementsByTagName("Properties")
+                            Me.aee = _resultDocument.GetElementsByTagName("TotalAvailable")
                             ' Count is reset first, so a reply without TotalAvailable reports 0.
                             ' With several TotalAvailable nodes, the last one that parses as a
                             ' number wins. One that fails to parse is logged and the earlier value
