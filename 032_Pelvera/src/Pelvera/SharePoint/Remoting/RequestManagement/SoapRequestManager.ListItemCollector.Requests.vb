@@ -23,7 +23,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private ack As XmlDocument
             Private _resultDocument As XmlDocument
             Private acl As XmlDocument
-            Private F6Jg9 As Object
+            Private _viewFieldsDocument As Object
 
             Private acm As XmlElement
             Private acn As XmlElement
@@ -121,8 +121,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             End If
                             If Not String.IsNullOrWhiteSpace(collectState.csj.ViewQuery.ViewFields) Then
                                 ' The caller's fields are loaded twice. acp is the element that
-                                ' gets sent, and acs is a copy built through F6Jg9.
-                                Me.acs = Me.F6Jg9.CreateNode(XmlNodeType.Element, "ViewFields", "")
+                                ' gets sent, and acs is a copy built through _viewFieldsDocument.
+                                Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
                                 acs.InnerXml = collectState.csj.ViewQuery.ViewFields
                                 Me.acp = Me.ack.CreateElement("ViewFields")
                                 Me.acp.InnerXml = collectState.csj.ViewQuery.ViewFields
@@ -177,7 +177,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me.acp Is Nothing Then
                         Me.acp = ack.CreateElement("ViewFields")
                         Me.acp.InnerXml = "<FieldRef Name='ID'/>" & "<FieldRef Name='FSObjType'/>" & "<FieldRef Name='DocIcon'/>" & "<FieldRef Name='Created'/>" & "<FieldRef Name='Modified'/>" & "<FieldRef Name='Author'/>" & "<FieldRef Name='Editor'/>"
-                        Me.acs = Me.F6Jg9.CreateNode(XmlNodeType.Element, "ViewFields", "")
+                        Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
                         Me.acs.InnerXml = Me.acp.InnerXml
                     End If
                     Try
