@@ -33,7 +33,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private acr As XmlElement
             Private acs As XmlNode
             Private act As Integer
-            Private T5A7QZ As Integer
+            Private _timeZoneId As Integer
             Private acu As DataSet
             Private acv As DataTable
             Private _metadataPropertiesTable As DataTable
@@ -383,7 +383,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' A missing Locale or TimeZone element, or a non-numeric value, ends up in
                         ' the outer handler.
                         Me.act = System.Convert.ToInt32(Me.acq.GetElementsByTagName("Locale")(0).InnerXml)
-                        Me.T5A7QZ = System.Convert.ToInt32(Me.acq.GetElementsByTagName("TimeZone")(0).InnerXml)
+                        Me._timeZoneId = System.Convert.ToInt32(Me.acq.GetElementsByTagName("TimeZone")(0).InnerXml)
                         Me.acr = listElement("ServerSettings")
                         If Me.acr IsNot Nothing Then
                             Dim serverRelativeUrl As XmlElement
