@@ -37,7 +37,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private acu As DataSet
             Private acv As DataTable
             Private _metadataPropertiesTable As DataTable
-            Private JojzH As DataRow
+            Private _fieldRow As DataRow
             ''' <summary>
             ''' Maps each matched field's internal name to its field type. Hashtable.Add throws on a
             ''' name that is already present.
@@ -234,11 +234,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             ' Columns.Add. If either throws, for example on a
                                             ' field listed twice, the row remains without a column
                                             ' and the count check below reports the mismatch.
-                                            Me.JojzH = Me.acv.NewRow()
-                                            Me.JojzH("InternalName") = internalName
-                                            Me.JojzH("DisplayName") = displayName
-                                            Me.JojzH("Type") = fieldType
-                                            Me.acv.Rows.Add(Me.JojzH)
+                                            Me._fieldRow = Me.acv.NewRow()
+                                            Me._fieldRow("InternalName") = internalName
+                                            Me._fieldRow("DisplayName") = displayName
+                                            Me._fieldRow("Type") = fieldType
+                                            Me.acv.Rows.Add(Me._fieldRow)
                                             Me.acx.Add(internalName, fieldType)
                                             Me._metadataPropertiesTable.Columns.Add(internalName)
                                             ' Lookups, and fields of the types iv accepts, are
