@@ -77,7 +77,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private adl As String
 
             Private adm As Boolean
-            Private P2NHrZ As DateTime
+            Private _collectStartTime As DateTime
 
             ''' <summary>
             ''' Builds the query, query options and view fields, reads the list schema, splits the
@@ -98,7 +98,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.acl = New XmlDocument
                 Me.acl.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
                 Me.acn = Me.acl.CreateElement("ResultItems")
-                P2NHrZ = DateTime.Now
+                _collectStartTime = DateTime.Now
                 acy = collectState.csj.RelativeUrl
                 collectState.csj.OnPrepareCollect()
                 Try
