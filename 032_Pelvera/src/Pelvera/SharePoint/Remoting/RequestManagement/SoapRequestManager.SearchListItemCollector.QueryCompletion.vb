@@ -10,7 +10,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class SearchListItemCollector
 
             Private _collectRequest As ISearchCollectRequest
-            Private adx As HttpRequestManager
+            Private _searchRequestManager As HttpRequestManager
             Private attachedSearchService As QueryService
             Private aee As XmlNodeList
             Private _countNode As XmlNode
@@ -286,7 +286,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' This is checked after each hit. Cancelling stops further hits
                                 ' but still reaches the aei.Set below.
-                                If Me.adx.CancelRequested Then
+                                If Me._searchRequestManager.CancelRequested Then
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Engine execution terminated due to user cancellation")
                                     Exit For
                                 End If

@@ -269,7 +269,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' Cancellation is checked only after a hit has been passed to
                                 ' OnCollect. The loop then stops and aei is still set below.
-                                isMatch = Me.adx.CancelRequested
+                                isMatch = Me._searchRequestManager.CancelRequested
                                 If isMatch Then
                                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Engine execution terminated due to user cancellation")
                                     Exit For
