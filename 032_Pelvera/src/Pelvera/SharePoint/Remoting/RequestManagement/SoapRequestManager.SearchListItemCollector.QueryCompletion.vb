@@ -17,7 +17,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _totalAvailable As Long
             Private aeh As Long
             Private vedGhZ As Long
-            Private aei As AutoResetEvent
+            Private _searchCompletedSignal As AutoResetEvent
             Private _retryCount As Integer
             Private _resultDocument As XmlDocument
             Private aej As XmlNodeList
@@ -29,31 +29,31 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' Search Query result event.
             ''' </summary>
             Private Sub CollectEnterpriseSearchResultCompleted(ByVal sender As Object, ByVal e As QueryCompletedEventArgs)
-                ' Every branch either hands the result to ProcessEnterpriseSearchResult, which then decides when to set aei,
-                ' or sets aei itself. A thread waiting on aei is therefore released on cancel,
+                ' Every branch either hands the result to ProcessEnterpriseSearchResult, which then decides when to set _searchCompletedSignal,
+                ' or sets _searchCompletedSignal itself. A thread waiting on _searchCompletedSignal is therefore released on cancel,
                 ' error, empty result or exception. Cancelled and Error are tested before Result
                 ' is read.
                 Try
                     If e.Cancelled Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", "Operation has been cancelled by the user")
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
                     ElseIf Not (e.Error Is Nothing) Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", "Error result returned", e.Error.Message)
                         If Not e.Error.InnerException Is Nothing Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", e.Error.InnerException.Message)
                         End If
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
                     Else
                         If (Not e.Result Is Nothing) Then
                             Me.ProcessEnterpriseSearchResult(e.Result)
                         Else
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", "No error, but no result returned")
-                            Me.aei.Set()
+                            Me._searchCompletedSignal.Set()
                         End If
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", ex.Message)
-                    Me.aei.Set()
+                    Me._searchCompletedSignal.Set()
                 End Try
             End Sub
             ''' <summary>
@@ -65,24 +65,24 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Try
                     If e.Cancelled Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "Operation has been cancelled by the user")
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
                     ElseIf Not (e.Error Is Nothing) Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "Error result returned", e.Error.Message)
                         If Not e.Error.InnerException Is Nothing Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", e.Error.InnerException.Message)
                         End If
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
                     Else
                         If (Not e.Result Is Nothing) Then
                             Me.ProcessStandardSearchResult(e.Result)
                         Else
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "No error, but no result returned")
-                            Me.aei.Set()
+                            Me._searchCompletedSignal.Set()
                         End If
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "CollectStandardSearchResultCompleted", ex.Message)
-                    Me.aei.Set()
+                    Me._searchCompletedSignal.Set()
                 End Try
             End Sub
             ''' <summary>
@@ -109,22 +109,22 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me._retryCount = 0
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
                     ElseIf result.Contains("ERROR_NO_RESULTS_FOUND") Then
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
                         Return
                     ElseIf result.Contains("ERROR_NO_RESPONSE") Then
                         ' The declaration is prepended because the response string is loaded as a
                         ' whole document. If result is not well-formed XML, LoadXml throws and the
-                        ' outer Catch sets aei.
+                        ' outer Catch sets _searchCompletedSignal.
                         Me._resultDocument = New XmlDocument
                         Me._resultDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
                         Dim errorNodes As XmlNodeList = Me._resultDocument.GetElementsByTagName("DebugErrorMessage")
                         If errorNodes.Count > 0 Then
                             Me._collectRequest.SearchQuery.ErrorMessage = (errorNodes(0).InnerText)
                         End If
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
                         Return
                     ElseIf result.Contains("ERROR_BAD_QUERY") Then
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
                         Return
                     ElseIf Me._retryCount > 5 Then
                         Me._retryCount = 0
@@ -139,7 +139,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me.aem(Me._collectRequest)
                             Return
                         Else
-                            Me.aei.Set()
+                            Me._searchCompletedSignal.Set()
                             Return
                         End If
 
@@ -285,7 +285,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 End Try
 
                                 ' This is checked after each hit. Cancelling stops further hits
-                                ' but still reaches the aei.Set below.
+                                ' but still reaches the _searchCompletedSignal.Set below.
                                 If Me._searchRequestManager.CancelRequested Then
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Engine execution terminated due to user cancellation")
                                     Exit For
@@ -293,10 +293,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Next
                         End If
 
-                        Me.aei.Set()
+                        Me._searchCompletedSignal.Set()
 
                     Else
-                        ' On the retry paths aei is not set. aeh changes only when the retry count
+                        ' On the retry paths _searchCompletedSignal is not set. aeh changes only when the retry count
                         ' reaches 3 (to 10) or 5 (to 5).
                         If Me._retryCount = 3 Then
                             Me.aeh = 10
@@ -306,7 +306,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchItemCollector", "ProcessEnterpriseSearchResult", ex.Message)
-                    Me.aei.Set()
+                    Me._searchCompletedSignal.Set()
                 End Try
             End Sub
 #End Region

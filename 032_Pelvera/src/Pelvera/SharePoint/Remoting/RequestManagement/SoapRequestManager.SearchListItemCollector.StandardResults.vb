@@ -19,7 +19,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me._retryCount = (Me._retryCount + 1)
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                         ' Blocks the calling thread for 10 seconds before aep is called again.
-                        ' _retryCount stays non-zero, so this reply is not parsed and aei is not set
+                        ' _retryCount stays non-zero, so this reply is not parsed and _searchCompletedSignal is not set
                         ' here.
                         Thread.Sleep(10000)
                         Me.aep()
@@ -45,7 +45,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 ' matched. Each one releases the wait and skips parsing.
                                 isMatch = searchResult.Contains("ERROR_NO_RESULTS_FOUND")
                                 If isMatch Then
-                                    Me.aei.[Set]()
+                                    Me._searchCompletedSignal.[Set]()
                                     Return
                                 End If
 
@@ -66,13 +66,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         Me._collectRequest.SearchQuery.ErrorMessage = debugMessages(0).InnerText
                                     End If
 
-                                    Me.aei.[Set]()
+                                    Me._searchCompletedSignal.[Set]()
                                     Return
                                 End If
 
                                 isMatch = searchResult.Contains("ERROR_BAD_QUERY")
                                 If isMatch Then
-                                    Me.aei.[Set]()
+                                    Me._searchCompletedSignal.[Set]()
                                     Return
                                 End If
 
@@ -96,7 +96,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                     isMatch = Me.ael >= 5
                                     If isMatch Then
-                                        Me.aei.[Set]()
+                                        Me._searchCompletedSignal.[Set]()
                                         Return
                                     End If
 
@@ -268,7 +268,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 End Try
 
                                 ' Cancellation is checked only after a hit has been passed to
-                                ' OnCollect. The loop then stops and aei is still set below.
+                                ' OnCollect. The loop then stops and _searchCompletedSignal is still set below.
                                 isMatch = Me._searchRequestManager.CancelRequested
                                 If isMatch Then
                                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Engine execution terminated due to user cancellation")
@@ -278,9 +278,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
 
                         ' Released once all hits are handled or the user cancels.
-                        Me.aei.[Set]()
+                        Me._searchCompletedSignal.[Set]()
                     Else
-                        ' A retry is pending, so nothing is parsed and aei is not set. aeh becomes
+                        ' A retry is pending, so nothing is parsed and _searchCompletedSignal is not set. aeh becomes
                         ' 10 on the third retry and 5 on the fifth.
                         isMatch = Me._retryCount = 3
                         If isMatch Then
@@ -296,9 +296,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchItemCollector", "ProcessStandardSearchResult", ex.Message)
-                    ' Any unexpected failure still sets aei, so a thread waiting on it is
+                    ' Any unexpected failure still sets _searchCompletedSignal, so a thread waiting on it is
                     ' released.
-                    Me.aei.[Set]()
+                    Me._searchCompletedSignal.[Set]()
                 End Try
             End Sub
 

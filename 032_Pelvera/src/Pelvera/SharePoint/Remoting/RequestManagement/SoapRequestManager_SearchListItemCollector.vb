@@ -51,10 +51,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.managedPropertyIdVsNames = New Dictionary(Of String, String)
                 Me.searchCompleted = New AutoResetEvent(False)
                 ' SoapRequestManager.SearchListItemCollector.QueryCompletion/.StandardResults.vb read the same request, manager, signal and property
-                ' table as _collectRequest, _searchRequestManager, aei and aek.
+                ' table as _collectRequest, _searchRequestManager, _searchCompletedSignal and aek.
                 Me._collectRequest = collectRequest
                 Me._searchRequestManager = requestManager
-                Me.aei = Me.searchCompleted
+                Me._searchCompletedSignal = Me.searchCompleted
                 Me.aek = Me.managedPropertyIdVsNames
             End Sub
 
