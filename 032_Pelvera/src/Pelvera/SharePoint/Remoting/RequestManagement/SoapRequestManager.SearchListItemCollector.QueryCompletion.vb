@@ -21,7 +21,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _retryCount As Integer
             Private _resultDocument As XmlDocument
             Private aej As XmlNodeList
-            Private aek As Dictionary(Of String, String)
+            Private _hitPropertyValues As Dictionary(Of String, String)
             Private ael As Integer
 
 #Region "Enterprise Search Management Sub Routine"
@@ -195,34 +195,34 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         ' skipped, so the first value of a name is kept.
                                         For Each propertyNode As XmlNode In propertiesElement
                                             Try
-                                                Me.aek.Add(propertyNode.ChildNodes.Item(0).InnerText.ToUpper, propertyNode.ChildNodes.Item(2).InnerText)
+                                                Me._hitPropertyValues.Add(propertyNode.ChildNodes.Item(0).InnerText.ToUpper, propertyNode.ChildNodes.Item(2).InnerText)
                                             Catch ex As Exception
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Loading search results into dictionary", ex.Message)
                                             End Try
                                         Next
                                     End If
 
-                                    If (Me.aek.ContainsKey("TITLE")) Then
-                                        If Not (String.IsNullOrEmpty(Me.aek.Item("TITLE"))) Then
-                                            title = Me.aek.Item("TITLE")
+                                    If (Me._hitPropertyValues.ContainsKey("TITLE")) Then
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues.Item("TITLE"))) Then
+                                            title = Me._hitPropertyValues.Item("TITLE")
                                         End If
                                     End If
 
-                                    If (Me.aek.ContainsKey("PATH")) Then
-                                        If Not (String.IsNullOrEmpty(Me.aek.Item("PATH"))) Then
-                                            path = Me.aek.Item("PATH")
+                                    If (Me._hitPropertyValues.ContainsKey("PATH")) Then
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues.Item("PATH"))) Then
+                                            path = Me._hitPropertyValues.Item("PATH")
                                         End If
                                     End If
 
-                                    If (Me.aek.ContainsKey("CONTENTCLASS")) Then
-                                        If Not (String.IsNullOrEmpty(Me.aek.Item("CONTENTCLASS"))) Then
-                                            contentClass = Me.aek.Item("CONTENTCLASS")
+                                    If (Me._hitPropertyValues.ContainsKey("CONTENTCLASS")) Then
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues.Item("CONTENTCLASS"))) Then
+                                            contentClass = Me._hitPropertyValues.Item("CONTENTCLASS")
                                         End If
                                     End If
 
-                                    If (Me.aek.ContainsKey("CREATED")) Then
-                                        If Not (String.IsNullOrEmpty(Me.aek.Item("CREATED"))) Then
-                                            Dim createdValue As String = Me.aek.Item("CREATED")
+                                    If (Me._hitPropertyValues.ContainsKey("CREATED")) Then
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues.Item("CREATED"))) Then
+                                            Dim createdValue As String = Me._hitPropertyValues.Item("CREATED")
                                             Try
                                                 ' Only the text before the first space is kept, so a
                                                 ' value holding several space-separated dates uses
@@ -244,9 +244,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         End If
                                     End If
 
-                                    If (Me.aek.ContainsKey("LASTMODIFIEDTIME")) Then
-                                        If Not (String.IsNullOrEmpty(Me.aek.Item("LASTMODIFIEDTIME"))) Then
-                                            Dim modifiedValue As String = Me.aek.Item("LASTMODIFIEDTIME")
+                                    If (Me._hitPropertyValues.ContainsKey("LASTMODIFIEDTIME")) Then
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues.Item("LASTMODIFIEDTIME"))) Then
+                                            Dim modifiedValue As String = Me._hitPropertyValues.Item("LASTMODIFIEDTIME")
                                             Try
                                                 Dim parts As String() = modifiedValue.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                                                 If parts.Length > 0 Then modifiedValue = parts(0)
@@ -278,10 +278,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Catch ex As Exception
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Processing search responses", ex.Message)
                                 Finally
-                                    ' aek is shared across hits, so clearing it here keeps one
+                                    ' _hitPropertyValues is shared across hits, so clearing it here keeps one
                                     ' hit's properties out of the next, even when processing
                                     ' failed.
-                                    Me.aek.Clear()
+                                    Me._hitPropertyValues.Clear()
                                 End Try
 
                                 ' This is checked after each hit. Cancelling stops further hits

@@ -165,7 +165,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                                 ' Add throw; this is logged and the first value is
                                                 ' kept. A property with fewer than three children is
                                                 ' skipped in the same way.
-                                                Me.aek.Add(propertyNode.ChildNodes(0).InnerText.ToUpper(), propertyNode.ChildNodes(2).InnerText)
+                                                Me._hitPropertyValues.Add(propertyNode.ChildNodes(0).InnerText.ToUpper(), propertyNode.ChildNodes(2).InnerText)
 
                                             Catch ex As Exception
                                                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Loading search results into dictionary", ex.Message)
@@ -173,31 +173,31 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         Next
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("TITLE")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("TITLE")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("TITLE"))) Then
-                                            title = Me.aek("TITLE")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("TITLE"))) Then
+                                            title = Me._hitPropertyValues("TITLE")
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("PATH")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("PATH")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("PATH"))) Then
-                                            path = Me.aek("PATH")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("PATH"))) Then
+                                            path = Me._hitPropertyValues("PATH")
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("CONTENTCLASS")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("CONTENTCLASS")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("CONTENTCLASS"))) Then
-                                            contentClass = Me.aek("CONTENTCLASS")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("CONTENTCLASS"))) Then
+                                            contentClass = Me._hitPropertyValues("CONTENTCLASS")
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("CREATED")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("CREATED")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("CREATED"))) Then
-                                            Dim createdValue As String = Me.aek("CREATED")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("CREATED"))) Then
+                                            Dim createdValue As String = Me._hitPropertyValues("CREATED")
                                             Try
                                                 ' Only the text before the first space is parsed.
                                                 Dim createdParts As String() = createdValue.Split(New Char() {CType(" ", Char)}, StringSplitOptions.RemoveEmptyEntries)
@@ -222,10 +222,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         End If
                                     End If
 
-                                    isMatch = Me.aek.ContainsKey("LASTMODIFIEDTIME")
+                                    isMatch = Me._hitPropertyValues.ContainsKey("LASTMODIFIEDTIME")
                                     If isMatch Then
-                                        If Not (String.IsNullOrEmpty(Me.aek("LASTMODIFIEDTIME"))) Then
-                                            Dim modifiedValue As String = Me.aek("LASTMODIFIEDTIME")
+                                        If Not (String.IsNullOrEmpty(Me._hitPropertyValues("LASTMODIFIEDTIME"))) Then
+                                            Dim modifiedValue As String = Me._hitPropertyValues("LASTMODIFIEDTIME")
 
                                             Try
                                                 ' Only the text before the first space is parsed.
@@ -264,7 +264,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     ' Clearing after every hit, even a failed one, is required.
                                     ' Without it the next hit's Add calls would throw on the names
                                     ' left over from this one.
-                                    Me.aek.Clear()
+                                    Me._hitPropertyValues.Clear()
                                 End Try
 
                                 ' Cancellation is checked only after a hit has been passed to

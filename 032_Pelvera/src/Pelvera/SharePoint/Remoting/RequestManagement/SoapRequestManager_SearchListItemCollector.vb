@@ -51,11 +51,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.managedPropertyIdVsNames = New Dictionary(Of String, String)
                 Me.searchCompleted = New AutoResetEvent(False)
                 ' SoapRequestManager.SearchListItemCollector.QueryCompletion/.StandardResults.vb read the same request, manager, signal and property
-                ' table as _collectRequest, _searchRequestManager, _searchCompletedSignal and aek.
+                ' table as _collectRequest, _searchRequestManager, _searchCompletedSignal and _hitPropertyValues.
                 Me._collectRequest = collectRequest
                 Me._searchRequestManager = requestManager
                 Me._searchCompletedSignal = Me.searchCompleted
-                Me.aek = Me.managedPropertyIdVsNames
+                Me._hitPropertyValues = Me.managedPropertyIdVsNames
             End Sub
 
             ''' <summary>
