@@ -20,7 +20,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _searchCompletedSignal As AutoResetEvent
             Private _retryCount As Integer
             Private _resultDocument As XmlDocument
-            Private aej As XmlNodeList
+            Private _propertyNodes As XmlNodeList
             Private _hitPropertyValues As Dictionary(Of String, String)
             Private ael As Integer
 
@@ -150,12 +150,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me._retryCount = 0 Then
 
                         Try
-                            Me.aej = Nothing
+                            Me._propertyNodes = Nothing
                             Me._resultDocument = New XmlDocument
-                            ' If LoadXml throws, aej stays Nothing, so the hit loop below does not
+                            ' If LoadXml throws, _propertyNodes stays Nothing, so the hit loop below does not
                             ' run on the list of an earlier call.
                             Me._resultDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
-                            Me.aej = Me._resultDocument.GetElementsByTagName("Properties")
+                            Me._propertyNodes = Me._resultDocument.GetElementsByTagName("Properties")
                             Me.aee = Me._resultDocument.GetElementsByTagName("TotalAvailable")
                             Me._totalAvailable = 0
                             Me._collectRequest.SearchQuery.Count = CStr(0)
@@ -176,8 +176,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Load search results into xml document", ex.Message)
                         End Try
 
-                        If Not (Me.aej Is Nothing) Then
-                            For index As Integer = 0 To Me.aej.Count - 1
+                        If Not (Me._propertyNodes Is Nothing) Then
+                            For index As Integer = 0 To Me._propertyNodes.Count - 1
 
                                 Dim title As String = String.Empty
                                 Dim path As String = String.Empty
@@ -185,7 +185,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Dim createdDate As Date = Date.MinValue
                                 Dim modifiedDate As Date = Date.MinValue
                                 Try
-                                    Dim propertiesElement As XmlElement = CType(Me.aej.Item(index), XmlElement)
+                                    Dim propertiesElement As XmlElement = CType(Me._propertyNodes.Item(index), XmlElement)
                                     If Not (propertiesElement Is Nothing) Then
                                         ' Each property node is read as a name in child 0 and a
                                         ' value in child 2. Names are uppercased so the lookups

@@ -111,11 +111,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     isMatch = (Me._retryCount = 0)
                     If isMatch Then
                         Try
-                            Me.aej = Nothing
+                            Me._propertyNodes = Nothing
                             Me._resultDocument = New System.Xml.XmlDocument()
                             Me._resultDocument.XmlResolver = Nothing
                             Me._resultDocument.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
-                            Me.aej = _resultDocument.GetElementsByTagName("Properties")
+                            Me._propertyNodes = _resultDocument.GetElementsByTagName("Properties")
                             Me.aee = _resultDocument.GetElementsByTagName("TotalAvailable")
                             ' Count is reset first, so a reply without TotalAvailable reports 0.
                             ' With several TotalAvailable nodes, the last one that parses as a
@@ -144,16 +144,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Dim title As String = String.Empty, path As String = String.Empty, contentClass As String = String.Empty
                         Dim created As DateTime = DateTime.MinValue, modified As DateTime = DateTime.MinValue
 
-                        isMatch = (Not (Me.aej) Is Nothing)
+                        isMatch = (Not (Me._propertyNodes) Is Nothing)
                         If isMatch Then
                             Dim propertiesElement As System.Xml.XmlElement
                             ' Each Properties element is one hit, and each hit is passed to
                             ' OnCollect.
-                            For index As Integer = 0 To (Me.aej.Count - 1)
+                            For index As Integer = 0 To (Me._propertyNodes.Count - 1)
                                 title = String.Empty : path = String.Empty : contentClass = String.Empty
                                 created = DateTime.MinValue : modified = DateTime.MinValue
                                 Try
-                                    propertiesElement = CType(Me.aej.Item(index), System.Xml.XmlElement)
+                                    propertiesElement = CType(Me._propertyNodes.Item(index), System.Xml.XmlElement)
 
                                     isMatch = (Not (propertiesElement) Is Nothing)
                                     If isMatch Then
