@@ -12,7 +12,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _collectRequest As ISearchCollectRequest
             Private _searchRequestManager As HttpRequestManager
             Private attachedSearchService As QueryService
-            Private aee As XmlNodeList
+            Private _totalAvailableNodes As XmlNodeList
             Private _countNode As XmlNode
             Private _totalAvailable As Long
             Private aeh As Long
@@ -156,14 +156,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' run on the list of an earlier call.
                             Me._resultDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
                             Me._propertyNodes = Me._resultDocument.GetElementsByTagName("Properties")
-                            Me.aee = Me._resultDocument.GetElementsByTagName("TotalAvailable")
+                            Me._totalAvailableNodes = Me._resultDocument.GetElementsByTagName("TotalAvailable")
                             Me._totalAvailable = 0
                             Me._collectRequest.SearchQuery.Count = CStr(0)
-                            If Not (Me.aee Is Nothing) Then
+                            If Not (Me._totalAvailableNodes Is Nothing) Then
                                 ' Each TotalAvailable node overwrites the count, so the last
                                 ' numeric one wins. A non-numeric node is logged and leaves the
                                 ' earlier value; for example, "120" then "abc" gives 120.
-                                For Each Me._countNode In Me.aee
+                                For Each Me._countNode In Me._totalAvailableNodes
                                     Try
                                         Me._totalAvailable = CLng(Me._countNode.InnerText)
                                         Me._collectRequest.SearchQuery.Count = CStr(Me._totalAvailable)

@@ -116,16 +116,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me._resultDocument.XmlResolver = Nothing
                             Me._resultDocument.LoadXml(("<?xml version='1.0' encoding='utf-8' ?>" + searchResult))
                             Me._propertyNodes = _resultDocument.GetElementsByTagName("Properties")
-                            Me.aee = _resultDocument.GetElementsByTagName("TotalAvailable")
+                            Me._totalAvailableNodes = _resultDocument.GetElementsByTagName("TotalAvailable")
                             ' Count is reset first, so a reply without TotalAvailable reports 0.
                             ' With several TotalAvailable nodes, the last one that parses as a
                             ' number wins. One that fails to parse is logged and the earlier value
                             ' is kept.
                             Me._totalAvailable = 0
                             Me._collectRequest.SearchQuery.Count = CStr(0)
-                            isMatch = (Not (Me.aee) Is Nothing)
+                            isMatch = (Not (Me._totalAvailableNodes) Is Nothing)
                             If isMatch Then
-                                For Each countNode As XmlNode In Me.aee
+                                For Each countNode As XmlNode In Me._totalAvailableNodes
                                     Me._countNode = countNode
                                     Try
                                         Me._totalAvailable = CLng(Me._countNode.InnerText)
