@@ -22,7 +22,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _resultDocument As XmlDocument
             Private _propertyNodes As XmlNodeList
             Private _hitPropertyValues As Dictionary(Of String, String)
-            Private ael As Integer
+            Private _pauseCount As Integer
 
 #Region "Enterprise Search Management Sub Routine"
             ''' <summary>
@@ -134,8 +134,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         RemoveHandler Me.attachedSearchService.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                         Me.vedGhZ += 100
 
-                        Me.ael += 1
-                        If Me.ael < 5 Then
+                        Me._pauseCount += 1
+                        If Me._pauseCount < 5 Then
                             Me.aem(Me._collectRequest)
                             Return
                         Else

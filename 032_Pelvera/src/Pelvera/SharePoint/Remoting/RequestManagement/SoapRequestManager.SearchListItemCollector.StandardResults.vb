@@ -76,7 +76,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Return
                                 End If
 
-                                ' Reached once six retries have been used. ael counts these 2
+                                ' Reached once six retries have been used. _pauseCount counts these 2
                                 ' minute pauses and vedGhZ grows by 100 per pause, so after three
                                 ' pauses it is 300 higher. Below 5, aem is called again; from 5
                                 ' on, the wait is released.
@@ -86,15 +86,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Thread.Sleep(120000)
                                     RemoveHandler Me.attachedSearchService.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                                     Me.vedGhZ = (Me.vedGhZ + 100)
-                                    Me.ael = (Me.ael + 1)
+                                    Me._pauseCount = (Me._pauseCount + 1)
 
-                                    isMatch = Me.ael < 5
+                                    isMatch = Me._pauseCount < 5
                                     If isMatch Then
                                         Me.aem(Me._collectRequest)
                                         Return
                                     End If
 
-                                    isMatch = Me.ael >= 5
+                                    isMatch = Me._pauseCount >= 5
                                     If isMatch Then
                                         Me._searchCompletedSignal.[Set]()
                                         Return
