@@ -224,7 +224,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 SendNextStandardSearchResultRequest()
             End Sub
 
-            Private Sub aem(ByVal request As ISearchCollectRequest)
+            Private Sub RestartCollect(ByVal request As ISearchCollectRequest)
                 DoCollect(request)
             End Sub
 

@@ -130,13 +130,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me._retryCount = 0
                         Threading.Thread.Sleep(120000)
 
-                        ' CollectEnterpriseSearchResultCompleted is detached from attachedSearchService before aem runs.
+                        ' CollectEnterpriseSearchResultCompleted is detached from attachedSearchService before RestartCollect runs.
                         RemoveHandler Me.attachedSearchService.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                         Me.vedGhZ += 100
 
                         Me._pauseCount += 1
                         If Me._pauseCount < 5 Then
-                            Me.aem(Me._collectRequest)
+                            Me.RestartCollect(Me._collectRequest)
                             Return
                         Else
                             Me._searchCompletedSignal.Set()

@@ -78,7 +78,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' Reached once six retries have been used. _pauseCount counts these 2
                                 ' minute pauses and vedGhZ grows by 100 per pause, so after three
-                                ' pauses it is 300 higher. Below 5, aem is called again; from 5
+                                ' pauses it is 300 higher. Below 5, RestartCollect is called again; from 5
                                 ' on, the wait is released.
                                 isMatch = Me._retryCount > 5
                                 If isMatch Then
@@ -90,7 +90,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                     isMatch = Me._pauseCount < 5
                                     If isMatch Then
-                                        Me.aem(Me._collectRequest)
+                                        Me.RestartCollect(Me._collectRequest)
                                         Return
                                     End If
 
