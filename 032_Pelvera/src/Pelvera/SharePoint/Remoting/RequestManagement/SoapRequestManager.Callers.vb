@@ -216,7 +216,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 CollectStandardSearchResultCompleted(sender, e)
             End Sub
 
-            Private Sub aeo()
+            Private Sub RequestNextSearchResults()
                 SendNextSearchResultRequest()
             End Sub
 

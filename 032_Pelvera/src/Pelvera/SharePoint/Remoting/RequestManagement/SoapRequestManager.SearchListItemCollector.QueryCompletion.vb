@@ -98,12 +98,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
                         Threading.Thread.Sleep(10000)
                         Me._retryCount += 1
-                        Me.aeo()
+                        Me.RequestNextSearchResults()
                     ElseIf result.Contains("System.Runtime.InteropServices.COMException") And Me._retryCount <= 5 Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
                         Threading.Thread.Sleep(10000)
                         Me._retryCount += 1
-                        Me.aeo()
+                        Me.RequestNextSearchResults()
                     ElseIf result.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException") Then
                         Me._collectRequest.SearchQuery.ErrorMessage = ("Property doesn't exist or is used in a manner inconsistent with schema settings.")
                         Me._retryCount = 0
