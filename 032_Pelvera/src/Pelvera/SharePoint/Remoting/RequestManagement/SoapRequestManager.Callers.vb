@@ -220,7 +220,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 SendNextSearchResultRequest()
             End Sub
 
-            Private Sub aep()
+            Private Sub RequestNextStandardResults()
                 SendNextStandardSearchResultRequest()
             End Sub
 

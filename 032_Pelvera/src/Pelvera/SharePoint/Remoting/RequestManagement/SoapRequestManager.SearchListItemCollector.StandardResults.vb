@@ -18,11 +18,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If isMatch Then
                         Me._retryCount = (Me._retryCount + 1)
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
-                        ' Blocks the calling thread for 10 seconds before aep is called again.
+                        ' Blocks the calling thread for 10 seconds before RequestNextStandardResults is called again.
                         ' _retryCount stays non-zero, so this reply is not parsed and _searchCompletedSignal is not set
                         ' here.
                         Thread.Sleep(10000)
-                        Me.aep()
+                        Me.RequestNextStandardResults()
 
                     Else
                         isMatch = searchResult.Contains("System.Runtime.InteropServices.COMException") And Me._retryCount <= 5
@@ -30,7 +30,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me._retryCount = (Me._retryCount + 1)
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                             Thread.Sleep(10000)
-                            Me.aep()
+                            Me.RequestNextStandardResults()
 
                         Else
                             'Added to handle invalid managed property exception in search baed backup/restore UI enhancements
