@@ -16,7 +16,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private acf As SoapRequestManager.ListItemCollectorCache
 
             Private _collectRequest As IListItemCollectRequest
-            Private acg As HttpRequestManager
+            Private _requestManager As HttpRequestManager
             Private ach As ListManagement.Lists
             Private aci As ViewManagement.Views
 
@@ -155,8 +155,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Try
                             Me.aci = New ViewManagement.Views()
                             aci.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.View)
-                            aci.Credentials = Me.acg.Credentials
-                            Me.acg.AssociateCredentialConfiguration(aci, collectState.csj.Url)
+                            aci.Credentials = Me._requestManager.Credentials
+                            Me._requestManager.AssociateCredentialConfiguration(aci, collectState.csj.Url)
                             acp = aci.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
                             acs = acp.CloneNode(True)
                         Catch exWebErr As SoapException
@@ -185,12 +185,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' completion handler use it.
                         Me.ach = New ListManagement.Lists()
                         ach.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.List)
-                        ach.Credentials = Me.acg.Credentials
-                        acg.AssociateCredentialConfiguration(ach, collectState.csj.Url)
+                        ach.Credentials = Me._requestManager.Credentials
+                        _requestManager.AssociateCredentialConfiguration(ach, collectState.csj.Url)
                         Dim listElement As XmlElement
                         ' A missing RootFolder, ServerTemplate or BaseType attribute, or a
                         ' non-numeric template or type, ends up in the outer handler.
-                        listElement = Me.acg.Soap.FetchListXml(collectState.csj.Url, collectState.csj.ListGuid, "", False)
+                        listElement = Me._requestManager.Soap.FetchListXml(collectState.csj.Url, collectState.csj.ListGuid, "", False)
                         Me.ada = listElement.Attributes("RootFolder").Value
                         Me._serverTemplate = CInt(listElement.Attributes("ServerTemplate").Value)
                         Me.adj = CInt(listElement.Attributes("BaseType").Value)
@@ -306,7 +306,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' A child in non-DataRow mode that reuses the parent schema also
                             ' shares the parent's batches.
                             If Me.acf Is Nothing OrElse collectState.csj.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
-                                If Me.ade > Me.acg.ListViewLookupThreshold Then
+                                If Me.ade > Me._requestManager.ListViewLookupThreshold Then
                                     ' Only when there are more lookups than
                                     ' ListViewLookupThreshold are they split across several
                                     ' requests.
@@ -348,7 +348,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             ' A to E. Batch 1 holds the other fields plus A, B and
                                             ' C. Batch 2 holds D and E. A pair can push a batch
                                             ' one ref past the threshold.
-                                            If chunkCount >= Me.acg.ListViewLookupThreshold OrElse lookupIndex >= Me.ade OrElse chunkFull Then
+                                            If chunkCount >= Me._requestManager.ListViewLookupThreshold OrElse lookupIndex >= Me.ade OrElse chunkFull Then
                                                 FieldBatches.Add(chunk.ToString())
                                                 chunk.Clear()
                                                 chunkCount = 0
@@ -455,7 +455,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' The batch replaces the view fields before the cancel check. An empty FieldBatches
                     ' throws here and goes to the general handler.
                     Me.acp.InnerXml = Me.FieldBatches(adh)
-                    If Me.acg.CancelRequested Then
+                    If Me._requestManager.CancelRequested Then
                         Me.CancelCollect()
                         Return
                     End If
