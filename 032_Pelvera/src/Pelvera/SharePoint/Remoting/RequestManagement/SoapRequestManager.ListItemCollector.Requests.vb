@@ -17,7 +17,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Private _collectRequest As IListItemCollectRequest
             Private _requestManager As HttpRequestManager
-            Private ach As ListManagement.Lists
+            Private _listsService As ListManagement.Lists
             Private aci As ViewManagement.Views
 
             Private ack As XmlDocument
@@ -183,10 +183,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Try
                         ' This proxy is kept. The asynchronous GetListItems calls and their
                         ' completion handler use it.
-                        Me.ach = New ListManagement.Lists()
-                        ach.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.List)
-                        ach.Credentials = Me._requestManager.Credentials
-                        _requestManager.AssociateCredentialConfiguration(ach, collectState.csj.Url)
+                        Me._listsService = New ListManagement.Lists()
+                        _listsService.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.List)
+                        _listsService.Credentials = Me._requestManager.Credentials
+                        _requestManager.AssociateCredentialConfiguration(_listsService, collectState.csj.Url)
                         Dim listElement As XmlElement
                         ' A missing RootFolder, ServerTemplate or BaseType attribute, or a
                         ' non-numeric template or type, ends up in the outer handler.
@@ -435,7 +435,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Me.adc = 0
                     ' The handler is attached before the first send, so the completion of that
                     ' call reaches adr.
-                    AddHandler ach.GetListItemsCompleted, AddressOf adr
+                    AddHandler _listsService.GetListItemsCompleted, AddressOf adr
                     SendCollectListItemRequest()
                 Catch ex As Exception
                     Dim details As String = collectState.csj.Url & ", " & collectState.csj.RelativeUrl & ", " & acy & ", " & aco.OuterXml
@@ -462,9 +462,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
                         ' Requests 50 rows per call. Without a view GUID the view name is passed
                         ' as Nothing.
-                        Me.ach.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me.acm, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me.acm, Nothing)
                     Else
-                        Me.ach.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me.acm, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me.acm, Nothing)
                     End If
                 Catch exWebErr As System.Net.WebException
                     ' A WebException at this point is logged together with its status, the item
