@@ -18,7 +18,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _collectRequest As IListItemCollectRequest
             Private _requestManager As HttpRequestManager
             Private _listsService As ListManagement.Lists
-            Private aci As ViewManagement.Views
+            Private _viewsService As ViewManagement.Views
 
             Private ack As XmlDocument
             Private _resultDocument As XmlDocument
@@ -153,11 +153,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' The view's own fields are fetched only when the caller gave none.
                     If Me.acp Is Nothing AndAlso Not collectState.csj.ViewGuid.Equals(Guid.Empty) Then
                         Try
-                            Me.aci = New ViewManagement.Views()
-                            aci.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.View)
-                            aci.Credentials = Me._requestManager.Credentials
-                            Me._requestManager.AssociateCredentialConfiguration(aci, collectState.csj.Url)
-                            acp = aci.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
+                            Me._viewsService = New ViewManagement.Views()
+                            _viewsService.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.View)
+                            _viewsService.Credentials = Me._requestManager.Credentials
+                            Me._requestManager.AssociateCredentialConfiguration(_viewsService, collectState.csj.Url)
+                            acp = _viewsService.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
                             acs = acp.CloneNode(True)
                         Catch exWebErr As SoapException
                             ' A SOAP fault falls back to the default fields below. Any other
@@ -166,9 +166,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             acp = Nothing
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "Collecting view", If(exWebErr.Detail IsNot Nothing, exWebErr.Detail.InnerText, exWebErr.Message))
                         Finally
-                            If Me.aci IsNot Nothing Then
-                                Me.aci.Dispose()
-                                Me.aci = Nothing
+                            If Me._viewsService IsNot Nothing Then
+                                Me._viewsService.Dispose()
+                                Me._viewsService = Nothing
                             End If
                         End Try
                     End If
