@@ -20,7 +20,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _listsService As ListManagement.Lists
             Private _viewsService As ViewManagement.Views
 
-            Private ack As XmlDocument
+            Private _queryDocument As XmlDocument
             Private _resultDocument As XmlDocument
             Private acl As XmlDocument
             Private _viewFieldsDocument As Object
@@ -92,8 +92,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 collectState.csk = Me
                 Dim reuseParentSchema As Boolean
                 reuseParentSchema = False
-                Me.ack = New XmlDocument
-                Me.acm = ack.CreateElement("QueryOptions")
+                Me._queryDocument = New XmlDocument
+                Me.acm = _queryDocument.CreateElement("QueryOptions")
                 Me._resultDocument = New XmlDocument
                 Me.acl = New XmlDocument
                 Me.acl.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
@@ -102,7 +102,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 acy = collectState.csj.RelativeUrl
                 collectState.csj.OnPrepareCollect()
                 Try
-                    Me.aco = ack.CreateElement("Query")
+                    Me.aco = _queryDocument.CreateElement("Query")
                     ' Default query content. It stays in place when no ViewQuery is given.
                     aco.InnerXml = "all"
                     adl = ""
@@ -124,7 +124,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 ' gets sent, and acs is a copy built through _viewFieldsDocument.
                                 Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
                                 acs.InnerXml = collectState.csj.ViewQuery.ViewFields
-                                Me.acp = Me.ack.CreateElement("ViewFields")
+                                Me.acp = Me._queryDocument.CreateElement("ViewFields")
                                 Me.acp.InnerXml = collectState.csj.ViewQuery.ViewFields
                             End If
                             ' adl collects option fragments. They go into QueryOptions after the
@@ -175,7 +175,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' Default field set. It is used when no fields came from the caller or the
                     ' view.
                     If Me.acp Is Nothing Then
-                        Me.acp = ack.CreateElement("ViewFields")
+                        Me.acp = _queryDocument.CreateElement("ViewFields")
                         Me.acp.InnerXml = "<FieldRef Name='ID'/>" & "<FieldRef Name='FSObjType'/>" & "<FieldRef Name='DocIcon'/>" & "<FieldRef Name='Created'/>" & "<FieldRef Name='Modified'/>" & "<FieldRef Name='Author'/>" & "<FieldRef Name='Editor'/>"
                         Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
                         Me.acs.InnerXml = Me.acp.InnerXml
