@@ -22,7 +22,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Private _queryDocument As XmlDocument
             Private _resultDocument As XmlDocument
-            Private acl As XmlDocument
+            Private _resultItemsDocument As XmlDocument
             Private _viewFieldsDocument As Object
 
             Private acm As XmlElement
@@ -95,9 +95,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me._queryDocument = New XmlDocument
                 Me.acm = _queryDocument.CreateElement("QueryOptions")
                 Me._resultDocument = New XmlDocument
-                Me.acl = New XmlDocument
-                Me.acl.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
-                Me.acn = Me.acl.CreateElement("ResultItems")
+                Me._resultItemsDocument = New XmlDocument
+                Me._resultItemsDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
+                Me.acn = Me._resultItemsDocument.CreateElement("ResultItems")
                 _collectStartTime = DateTime.Now
                 acy = collectState.csj.RelativeUrl
                 collectState.csj.OnPrepareCollect()
