@@ -25,7 +25,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _resultItemsDocument As XmlDocument
             Private _viewFieldsDocument As Object
 
-            Private acm As XmlElement
+            Private _queryOptionsNode As XmlElement
             Private acn As XmlElement
             Private aco As XmlElement
             Private acp As XmlElement
@@ -93,7 +93,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Dim reuseParentSchema As Boolean
                 reuseParentSchema = False
                 Me._queryDocument = New XmlDocument
-                Me.acm = _queryDocument.CreateElement("QueryOptions")
+                Me._queryOptionsNode = _queryDocument.CreateElement("QueryOptions")
                 Me._resultDocument = New XmlDocument
                 Me._resultItemsDocument = New XmlDocument
                 Me._resultItemsDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
@@ -405,7 +405,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             End If
                         End If
                         ' Folder comes first, followed by the options from adl.
-                        Me.acm.InnerXml &= "<Folder>" & System.Security.SecurityElement.Escape(acy) & "</Folder>" & Me.adl
+                        Me._queryOptionsNode.InnerXml &= "<Folder>" & System.Security.SecurityElement.Escape(acy) & "</Folder>" & Me.adl
                         Try
                             ' When Url ends with the site path, that path is cut off before
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
@@ -462,9 +462,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
                         ' Requests 50 rows per call. Without a view GUID the view name is passed
                         ' as Nothing.
-                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me.acm, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me._queryOptionsNode, Nothing)
                     Else
-                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me.acm, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me._queryOptionsNode, Nothing)
                     End If
                 Catch exWebErr As System.Net.WebException
                     ' A WebException at this point is logged together with its status, the item
@@ -473,13 +473,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Message)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Status.ToString())
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me.adc & "] items")
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me.acm.InnerXml & "]")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me.acp.InnerXml)
                 Catch ex As Exception
                     Me.adm = False
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", ex.Message)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me.adc & "] items")
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me.acm.InnerXml & "]")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me.acp.InnerXml)
                 End Try
             End Sub
