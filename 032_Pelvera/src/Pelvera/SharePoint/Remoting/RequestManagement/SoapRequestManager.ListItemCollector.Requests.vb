@@ -26,7 +26,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _viewFieldsDocument As Object
 
             Private _queryOptionsNode As XmlElement
-            Private acn As XmlElement
+            Private _resultItemsNode As XmlElement
             Private aco As XmlElement
             Private acp As XmlElement
             Private acq As XmlElement
@@ -97,7 +97,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me._resultDocument = New XmlDocument
                 Me._resultItemsDocument = New XmlDocument
                 Me._resultItemsDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
-                Me.acn = Me._resultItemsDocument.CreateElement("ResultItems")
+                Me._resultItemsNode = Me._resultItemsDocument.CreateElement("ResultItems")
                 _collectStartTime = DateTime.Now
                 acy = collectState.csj.RelativeUrl
                 collectState.csj.OnPrepareCollect()
