@@ -27,7 +27,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Private _queryOptionsNode As XmlElement
             Private _resultItemsNode As XmlElement
-            Private aco As XmlElement
+            Private _queryNode As XmlElement
             Private acp As XmlElement
             Private acq As XmlElement
             Private acr As XmlElement
@@ -102,22 +102,22 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 acy = collectState.csj.RelativeUrl
                 collectState.csj.OnPrepareCollect()
                 Try
-                    Me.aco = _queryDocument.CreateElement("Query")
+                    Me._queryNode = _queryDocument.CreateElement("Query")
                     ' Default query content. It stays in place when no ViewQuery is given.
-                    aco.InnerXml = "all"
+                    _queryNode.InnerXml = "all"
                     adl = ""
                     Me.acp = Nothing
                     If collectState.csj.ViewQuery IsNot Nothing Then
                         Try
                             If collectState.csj.ViewQuery.Query Is Nothing OrElse collectState.csj.ViewQuery.Query.Trim() = String.Empty Then
-                                aco.InnerXml = "all"
+                                _queryNode.InnerXml = "all"
                                 If collectState.csj.CollectResultType = RequestResultType.RawXml Then
                                     ' With raw XML results and no query, the default is replaced
                                     ' by a filter on an empty DocIcon value.
-                                    aco.InnerXml = "<Where><Eq><FieldRef Name='DocIcon'/><Value Type='Text'></Value></Eq></Where>"
+                                    _queryNode.InnerXml = "<Where><Eq><FieldRef Name='DocIcon'/><Value Type='Text'></Value></Eq></Where>"
                                 End If
                             Else
-                                aco.InnerXml = collectState.csj.ViewQuery.Query
+                                _queryNode.InnerXml = collectState.csj.ViewQuery.Query
                             End If
                             If Not String.IsNullOrWhiteSpace(collectState.csj.ViewQuery.ViewFields) Then
                                 ' The caller's fields are loaded twice. acp is the element that
@@ -438,7 +438,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     AddHandler _listsService.GetListItemsCompleted, AddressOf adr
                     SendCollectListItemRequest()
                 Catch ex As Exception
-                    Dim details As String = collectState.csj.Url & ", " & collectState.csj.RelativeUrl & ", " & acy & ", " & aco.OuterXml
+                    Dim details As String = collectState.csj.Url & ", " & collectState.csj.RelativeUrl & ", " & acy & ", " & _queryNode.OuterXml
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", details)
                     Thread.Sleep(10000)
                     Throw New RemotingException("CollectListItem failed: " & details, ex)
@@ -462,9 +462,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
                         ' Requests 50 rows per call. Without a view GUID the view name is passed
                         ' as Nothing.
-                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me._queryOptionsNode, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me._queryNode, Me.acp, 50, Me._queryOptionsNode, Nothing)
                     Else
-                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me._queryOptionsNode, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me._queryNode, Me.acp, 50, Me._queryOptionsNode, Nothing)
                     End If
                 Catch exWebErr As System.Net.WebException
                     ' A WebException at this point is logged together with its status, the item
