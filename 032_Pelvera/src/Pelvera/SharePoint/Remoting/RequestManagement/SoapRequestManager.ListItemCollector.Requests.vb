@@ -28,7 +28,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _queryOptionsNode As XmlElement
             Private _resultItemsNode As XmlElement
             Private _queryNode As XmlElement
-            Private acp As XmlElement
+            Private _viewFieldsNode As XmlElement
             Private acq As XmlElement
             Private acr As XmlElement
             Private acs As XmlNode
@@ -106,7 +106,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' Default query content. It stays in place when no ViewQuery is given.
                     _queryNode.InnerXml = "all"
                     adl = ""
-                    Me.acp = Nothing
+                    Me._viewFieldsNode = Nothing
                     If collectState.csj.ViewQuery IsNot Nothing Then
                         Try
                             If collectState.csj.ViewQuery.Query Is Nothing OrElse collectState.csj.ViewQuery.Query.Trim() = String.Empty Then
@@ -120,12 +120,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 _queryNode.InnerXml = collectState.csj.ViewQuery.Query
                             End If
                             If Not String.IsNullOrWhiteSpace(collectState.csj.ViewQuery.ViewFields) Then
-                                ' The caller's fields are loaded twice. acp is the element that
+                                ' The caller's fields are loaded twice. _viewFieldsNode is the element that
                                 ' gets sent, and acs is a copy built through _viewFieldsDocument.
                                 Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
                                 acs.InnerXml = collectState.csj.ViewQuery.ViewFields
-                                Me.acp = Me._queryDocument.CreateElement("ViewFields")
-                                Me.acp.InnerXml = collectState.csj.ViewQuery.ViewFields
+                                Me._viewFieldsNode = Me._queryDocument.CreateElement("ViewFields")
+                                Me._viewFieldsNode.InnerXml = collectState.csj.ViewQuery.ViewFields
                             End If
                             ' adl collects option fragments. They go into QueryOptions after the
                             ' Folder element.
@@ -151,19 +151,19 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End Try
                     End If
                     ' The view's own fields are fetched only when the caller gave none.
-                    If Me.acp Is Nothing AndAlso Not collectState.csj.ViewGuid.Equals(Guid.Empty) Then
+                    If Me._viewFieldsNode Is Nothing AndAlso Not collectState.csj.ViewGuid.Equals(Guid.Empty) Then
                         Try
                             Me._viewsService = New ViewManagement.Views()
                             _viewsService.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.View)
                             _viewsService.Credentials = Me._requestManager.Credentials
                             Me._requestManager.AssociateCredentialConfiguration(_viewsService, collectState.csj.Url)
-                            acp = _viewsService.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
-                            acs = acp.CloneNode(True)
+                            _viewFieldsNode = _viewsService.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
+                            acs = _viewFieldsNode.CloneNode(True)
                         Catch exWebErr As SoapException
                             ' A SOAP fault falls back to the default fields below. Any other
                             ' exception skips that fallback and reaches the outer handler, after
                             ' Finally has disposed the Views proxy.
-                            acp = Nothing
+                            _viewFieldsNode = Nothing
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "Collecting view", If(exWebErr.Detail IsNot Nothing, exWebErr.Detail.InnerText, exWebErr.Message))
                         Finally
                             If Me._viewsService IsNot Nothing Then
@@ -174,11 +174,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                     ' Default field set. It is used when no fields came from the caller or the
                     ' view.
-                    If Me.acp Is Nothing Then
-                        Me.acp = _queryDocument.CreateElement("ViewFields")
-                        Me.acp.InnerXml = "<FieldRef Name='ID'/>" & "<FieldRef Name='FSObjType'/>" & "<FieldRef Name='DocIcon'/>" & "<FieldRef Name='Created'/>" & "<FieldRef Name='Modified'/>" & "<FieldRef Name='Author'/>" & "<FieldRef Name='Editor'/>"
+                    If Me._viewFieldsNode Is Nothing Then
+                        Me._viewFieldsNode = _queryDocument.CreateElement("ViewFields")
+                        Me._viewFieldsNode.InnerXml = "<FieldRef Name='ID'/>" & "<FieldRef Name='FSObjType'/>" & "<FieldRef Name='DocIcon'/>" & "<FieldRef Name='Created'/>" & "<FieldRef Name='Modified'/>" & "<FieldRef Name='Author'/>" & "<FieldRef Name='Editor'/>"
                         Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
-                        Me.acs.InnerXml = Me.acp.InnerXml
+                        Me.acs.InnerXml = Me._viewFieldsNode.InnerXml
                     End If
                     Try
                         ' This proxy is kept. The asynchronous GetListItems calls and their
@@ -210,7 +210,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' Every schema field is compared with every view field, trimmed and
                             ' case-insensitive. Fields that are not in the view are ignored.
                             For Each fieldElement As XmlElement In fieldsElement.ChildNodes
-                                For Each viewField As XmlElement In acp
+                                For Each viewField As XmlElement In _viewFieldsNode
                                     Dim internalName As String
                                     internalName = fieldElement.Attributes("Name").Value
                                     Try
@@ -255,12 +255,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     End Try
                                 Next
                             Next
-                        ElseIf Me.acf Is Nothing OrElse Not Me.acf.adw(collectState.csj, acp) Then
+                        ElseIf Me.acf Is Nothing OrElse Not Me.acf.adw(collectState.csj, _viewFieldsNode) Then
                             acx = New Hashtable()
                             Dim fieldsElement As XmlElement
                             fieldsElement = listElement("Fields")
                             For Each fieldElement As XmlElement In fieldsElement.ChildNodes
-                                For Each viewField As XmlElement In acp
+                                For Each viewField As XmlElement In _viewFieldsNode
                                     Try
                                         Dim internalName As String
                                         internalName = fieldElement.Attributes("Name").Value.Trim()
@@ -454,7 +454,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Try
                     ' The batch replaces the view fields before the cancel check. An empty FieldBatches
                     ' throws here and goes to the general handler.
-                    Me.acp.InnerXml = Me.FieldBatches(adh)
+                    Me._viewFieldsNode.InnerXml = Me.FieldBatches(adh)
                     If Me._requestManager.CancelRequested Then
                         Me.CancelCollect()
                         Return
@@ -462,9 +462,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
                         ' Requests 50 rows per call. Without a view GUID the view name is passed
                         ' as Nothing.
-                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me._queryNode, Me.acp, 50, Me._queryOptionsNode, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Nothing, Me._queryNode, Me._viewFieldsNode, 50, Me._queryOptionsNode, Nothing)
                     Else
-                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me._queryNode, Me.acp, 50, Me._queryOptionsNode, Nothing)
+                        Me._listsService.GetListItemsAsync(Me._collectRequest.ListGuid.ToString(), Me._collectRequest.ViewGuid.ToString(), Me._queryNode, Me._viewFieldsNode, 50, Me._queryOptionsNode, Nothing)
                     End If
                 Catch exWebErr As System.Net.WebException
                     ' A WebException at this point is logged together with its status, the item
@@ -474,13 +474,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Status.ToString())
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me.adc & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me.acp.InnerXml)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me._viewFieldsNode.InnerXml)
                 Catch ex As Exception
                     Me.adm = False
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", ex.Message)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me.adc & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me.acp.InnerXml)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me._viewFieldsNode.InnerXml)
                 End Try
             End Sub
 
