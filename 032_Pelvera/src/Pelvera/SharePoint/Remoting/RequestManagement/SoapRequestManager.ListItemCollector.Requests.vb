@@ -29,7 +29,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _resultItemsNode As XmlElement
             Private _queryNode As XmlElement
             Private _viewFieldsNode As XmlElement
-            Private acq As XmlElement
+            Private _regionalSettingsNode As XmlElement
             Private acr As XmlElement
             Private acs As XmlNode
             Private act As Integer
@@ -379,11 +379,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me.adi = Me.FieldBatches.Count
                         End If
 
-                        Me.acq = listElement("RegionalSettings")
+                        Me._regionalSettingsNode = listElement("RegionalSettings")
                         ' A missing Locale or TimeZone element, or a non-numeric value, ends up in
                         ' the outer handler.
-                        Me.act = System.Convert.ToInt32(Me.acq.GetElementsByTagName("Locale")(0).InnerXml)
-                        Me._timeZoneId = System.Convert.ToInt32(Me.acq.GetElementsByTagName("TimeZone")(0).InnerXml)
+                        Me.act = System.Convert.ToInt32(Me._regionalSettingsNode.GetElementsByTagName("Locale")(0).InnerXml)
+                        Me._timeZoneId = System.Convert.ToInt32(Me._regionalSettingsNode.GetElementsByTagName("TimeZone")(0).InnerXml)
                         Me.acr = listElement("ServerSettings")
                         If Me.acr IsNot Nothing Then
                             Dim serverRelativeUrl As XmlElement
