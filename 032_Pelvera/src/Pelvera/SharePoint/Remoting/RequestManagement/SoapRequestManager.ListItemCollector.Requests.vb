@@ -30,7 +30,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _queryNode As XmlElement
             Private _viewFieldsNode As XmlElement
             Private _regionalSettingsNode As XmlElement
-            Private acr As XmlElement
+            Private _serverSettingsNode As XmlElement
             Private acs As XmlNode
             Private act As Integer
             Private _timeZoneId As Integer
@@ -384,10 +384,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' the outer handler.
                         Me.act = System.Convert.ToInt32(Me._regionalSettingsNode.GetElementsByTagName("Locale")(0).InnerXml)
                         Me._timeZoneId = System.Convert.ToInt32(Me._regionalSettingsNode.GetElementsByTagName("TimeZone")(0).InnerXml)
-                        Me.acr = listElement("ServerSettings")
-                        If Me.acr IsNot Nothing Then
+                        Me._serverSettingsNode = listElement("ServerSettings")
+                        If Me._serverSettingsNode IsNot Nothing Then
                             Dim serverRelativeUrl As XmlElement
-                            serverRelativeUrl = Me.acr.Item("ServerRelativeUrl")
+                            serverRelativeUrl = Me._serverSettingsNode.Item("ServerRelativeUrl")
                             If serverRelativeUrl IsNot Nothing Then
                                 Me.acz = serverRelativeUrl.InnerText
                             End If
