@@ -31,7 +31,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _viewFieldsNode As XmlElement
             Private _regionalSettingsNode As XmlElement
             Private _serverSettingsNode As XmlElement
-            Private acs As XmlNode
+            Private _viewFieldsCopy As XmlNode
             Private act As Integer
             Private _timeZoneId As Integer
             Private acu As DataSet
@@ -121,9 +121,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             End If
                             If Not String.IsNullOrWhiteSpace(collectState.csj.ViewQuery.ViewFields) Then
                                 ' The caller's fields are loaded twice. _viewFieldsNode is the element that
-                                ' gets sent, and acs is a copy built through _viewFieldsDocument.
-                                Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
-                                acs.InnerXml = collectState.csj.ViewQuery.ViewFields
+                                ' gets sent, and _viewFieldsCopy is a copy built through _viewFieldsDocument.
+                                Me._viewFieldsCopy = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
+                                _viewFieldsCopy.InnerXml = collectState.csj.ViewQuery.ViewFields
                                 Me._viewFieldsNode = Me._queryDocument.CreateElement("ViewFields")
                                 Me._viewFieldsNode.InnerXml = collectState.csj.ViewQuery.ViewFields
                             End If
@@ -158,7 +158,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             _viewsService.Credentials = Me._requestManager.Credentials
                             Me._requestManager.AssociateCredentialConfiguration(_viewsService, collectState.csj.Url)
                             _viewFieldsNode = _viewsService.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
-                            acs = _viewFieldsNode.CloneNode(True)
+                            _viewFieldsCopy = _viewFieldsNode.CloneNode(True)
                         Catch exWebErr As SoapException
                             ' A SOAP fault falls back to the default fields below. Any other
                             ' exception skips that fallback and reaches the outer handler, after
@@ -177,8 +177,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me._viewFieldsNode Is Nothing Then
                         Me._viewFieldsNode = _queryDocument.CreateElement("ViewFields")
                         Me._viewFieldsNode.InnerXml = "<FieldRef Name='ID'/>" & "<FieldRef Name='FSObjType'/>" & "<FieldRef Name='DocIcon'/>" & "<FieldRef Name='Created'/>" & "<FieldRef Name='Modified'/>" & "<FieldRef Name='Author'/>" & "<FieldRef Name='Editor'/>"
-                        Me.acs = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
-                        Me.acs.InnerXml = Me._viewFieldsNode.InnerXml
+                        Me._viewFieldsCopy = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
+                        Me._viewFieldsCopy.InnerXml = Me._viewFieldsNode.InnerXml
                     End If
                     Try
                         ' This proxy is kept. The asynchronous GetListItems calls and their
