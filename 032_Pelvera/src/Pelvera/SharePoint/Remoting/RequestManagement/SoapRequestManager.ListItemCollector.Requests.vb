@@ -32,7 +32,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _regionalSettingsNode As XmlElement
             Private _serverSettingsNode As XmlElement
             Private _viewFieldsCopy As XmlNode
-            Private act As Integer
+            Private _localeId As Integer
             Private _timeZoneId As Integer
             Private acu As DataSet
             Private acv As DataTable
@@ -382,7 +382,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me._regionalSettingsNode = listElement("RegionalSettings")
                         ' A missing Locale or TimeZone element, or a non-numeric value, ends up in
                         ' the outer handler.
-                        Me.act = System.Convert.ToInt32(Me._regionalSettingsNode.GetElementsByTagName("Locale")(0).InnerXml)
+                        Me._localeId = System.Convert.ToInt32(Me._regionalSettingsNode.GetElementsByTagName("Locale")(0).InnerXml)
                         Me._timeZoneId = System.Convert.ToInt32(Me._regionalSettingsNode.GetElementsByTagName("TimeZone")(0).InnerXml)
                         Me._serverSettingsNode = listElement("ServerSettings")
                         If Me._serverSettingsNode IsNot Nothing Then
