@@ -34,7 +34,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _viewFieldsCopy As XmlNode
             Private _localeId As Integer
             Private _timeZoneId As Integer
-            Private acu As DataSet
+            Private _metadataSet As DataSet
             Private acv As DataTable
             Private _metadataPropertiesTable As DataTable
             Private _fieldRow As DataRow
@@ -427,9 +427,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Throw New RemotingException(If(exWebErr.Detail IsNot Nothing, exWebErr.Detail.InnerText, exWebErr.Message), exWebErr)
                     End Try
                     If collectState.csj.CollectResultType = RequestResultType.DataRow Then
-                        Me.acu = New DataSet("Metadata")
-                        Me.acu.Tables.Add(Me.acv)
-                        Me.acu.Tables.Add(Me._metadataPropertiesTable)
+                        Me._metadataSet = New DataSet("Metadata")
+                        Me._metadataSet.Tables.Add(Me.acv)
+                        Me._metadataSet.Tables.Add(Me._metadataPropertiesTable)
                     End If
                     Me.adb = 0
                     Me.adc = 0
