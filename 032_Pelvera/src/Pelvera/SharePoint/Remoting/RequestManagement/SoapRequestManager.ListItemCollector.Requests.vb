@@ -35,7 +35,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _localeId As Integer
             Private _timeZoneId As Integer
             Private _metadataSet As DataSet
-            Private acv As DataTable
+            Private _fieldsTable As DataTable
             Private _metadataPropertiesTable As DataTable
             Private _fieldRow As DataRow
             ''' <summary>
@@ -200,10 +200,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
                         If collectState.csj.CollectResultType = RequestResultType.DataRow Then
                             Me.acx = New Hashtable()
-                            Me.acv = New DataTable("MetadataSchema")
-                            Me.acv.Columns.Add("InternalName")
-                            Me.acv.Columns.Add("DisplayName")
-                            Me.acv.Columns.Add("Type")
+                            Me._fieldsTable = New DataTable("MetadataSchema")
+                            Me._fieldsTable.Columns.Add("InternalName")
+                            Me._fieldsTable.Columns.Add("DisplayName")
+                            Me._fieldsTable.Columns.Add("Type")
                             Me._metadataPropertiesTable = New DataTable("MetadataProperties")
                             Dim fieldsElement As XmlElement
                             fieldsElement = listElement("Fields")
@@ -234,11 +234,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             ' Columns.Add. If either throws, for example on a
                                             ' field listed twice, the row remains without a column
                                             ' and the count check below reports the mismatch.
-                                            Me._fieldRow = Me.acv.NewRow()
+                                            Me._fieldRow = Me._fieldsTable.NewRow()
                                             Me._fieldRow("InternalName") = internalName
                                             Me._fieldRow("DisplayName") = displayName
                                             Me._fieldRow("Type") = fieldType
-                                            Me.acv.Rows.Add(Me._fieldRow)
+                                            Me._fieldsTable.Rows.Add(Me._fieldRow)
                                             Me.acx.Add(internalName, fieldType)
                                             Me._metadataPropertiesTable.Columns.Add(internalName)
                                             ' Lookups, and fields of the types iv accepts, are
@@ -298,7 +298,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
                         ' mismatch no batches are built and adh and adi are left unchanged.
-                        If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me._metadataPropertiesTable.Columns.Count <> Me.acv.Rows.Count Then
+                        If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me._metadataPropertiesTable.Columns.Count <> Me._fieldsTable.Rows.Count Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
                         Else
                             Dim otherFields As New StringBuilder
@@ -428,7 +428,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End Try
                     If collectState.csj.CollectResultType = RequestResultType.DataRow Then
                         Me._metadataSet = New DataSet("Metadata")
-                        Me._metadataSet.Tables.Add(Me.acv)
+                        Me._metadataSet.Tables.Add(Me._fieldsTable)
                         Me._metadataSet.Tables.Add(Me._metadataPropertiesTable)
                     End If
                     Me.adb = 0
