@@ -43,7 +43,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' name that is already present.
             ''' </summary>
             Friend acx As Hashtable
-            Private acy As String
+            Private _folderUrl As String
             Private acz As String
             Private ada As String
             Private adb As Integer
@@ -99,7 +99,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me._resultItemsDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
                 Me._resultItemsNode = Me._resultItemsDocument.CreateElement("ResultItems")
                 _collectStartTime = DateTime.Now
-                acy = collectState.csj.RelativeUrl
+                _folderUrl = collectState.csj.RelativeUrl
                 collectState.csj.OnPrepareCollect()
                 Try
                     Me._queryNode = _queryDocument.CreateElement("Query")
@@ -196,7 +196,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me.adj = CInt(listElement.Attributes("BaseType").Value)
                         ' An empty relative URL means the query targets the list's root folder.
                         If collectState.csj.RelativeUrl = String.Empty Then
-                            acy = ada
+                            _folderUrl = ada
                         End If
                         If collectState.csj.CollectResultType = RequestResultType.DataRow Then
                             Me.acx = New Hashtable()
@@ -398,14 +398,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
                         ' Makes the folder site-relative. For example, "/sites/team/Docs/2024"
                         ' with acz "/sites/team" becomes "Docs/2024". The comparison ignores case.
-                        If acy.StartsWith(acz, StringComparison.InvariantCultureIgnoreCase) Then
-                            acy = acy.Substring(acz.Length)
-                            If acy.StartsWith("/") Then
-                                acy = acy.Substring(1)
+                        If _folderUrl.StartsWith(acz, StringComparison.InvariantCultureIgnoreCase) Then
+                            _folderUrl = _folderUrl.Substring(acz.Length)
+                            If _folderUrl.StartsWith("/") Then
+                                _folderUrl = _folderUrl.Substring(1)
                             End If
                         End If
                         ' Folder comes first, followed by the options from adl.
-                        Me._queryOptionsNode.InnerXml &= "<Folder>" & System.Security.SecurityElement.Escape(acy) & "</Folder>" & Me.adl
+                        Me._queryOptionsNode.InnerXml &= "<Folder>" & System.Security.SecurityElement.Escape(_folderUrl) & "</Folder>" & Me.adl
                         Try
                             ' When Url ends with the site path, that path is cut off before
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
@@ -438,7 +438,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     AddHandler _listsService.GetListItemsCompleted, AddressOf adr
                     SendCollectListItemRequest()
                 Catch ex As Exception
-                    Dim details As String = collectState.csj.Url & ", " & collectState.csj.RelativeUrl & ", " & acy & ", " & _queryNode.OuterXml
+                    Dim details As String = collectState.csj.Url & ", " & collectState.csj.RelativeUrl & ", " & _folderUrl & ", " & _queryNode.OuterXml
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", details)
                     Thread.Sleep(10000)
                     Throw New RemotingException("CollectListItem failed: " & details, ex)
