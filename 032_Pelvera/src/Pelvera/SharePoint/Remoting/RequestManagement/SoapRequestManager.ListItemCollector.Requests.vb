@@ -44,7 +44,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' </summary>
             Friend acx As Hashtable
             Private _folderUrl As String
-            Private acz As String
+            Private _serverRelativeUrl As String
             Private ada As String
             Private adb As Integer
             Private adc As Integer
@@ -389,17 +389,17 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Dim serverRelativeUrl As XmlElement
                             serverRelativeUrl = Me._serverSettingsNode.Item("ServerRelativeUrl")
                             If serverRelativeUrl IsNot Nothing Then
-                                Me.acz = serverRelativeUrl.InnerText
+                                Me._serverRelativeUrl = serverRelativeUrl.InnerText
                             End If
                         Else
                             ' Without ServerSettings, the site path is derived from the list's
                             ' root folder.
-                            Me.acz = HttpRequestManager.GetRelativeTreeLocation(listElement.Attributes("RootFolder").Value)
+                            Me._serverRelativeUrl = HttpRequestManager.GetRelativeTreeLocation(listElement.Attributes("RootFolder").Value)
                         End If
                         ' Makes the folder site-relative. For example, "/sites/team/Docs/2024"
-                        ' with acz "/sites/team" becomes "Docs/2024". The comparison ignores case.
-                        If _folderUrl.StartsWith(acz, StringComparison.InvariantCultureIgnoreCase) Then
-                            _folderUrl = _folderUrl.Substring(acz.Length)
+                        ' with _serverRelativeUrl "/sites/team" becomes "Docs/2024". The comparison ignores case.
+                        If _folderUrl.StartsWith(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
+                            _folderUrl = _folderUrl.Substring(_serverRelativeUrl.Length)
                             If _folderUrl.StartsWith("/") Then
                                 _folderUrl = _folderUrl.Substring(1)
                             End If
@@ -410,8 +410,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' When Url ends with the site path, that path is cut off before
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
                             ' Url.
-                            If collectState.csj.Url.EndsWith(acz, StringComparison.InvariantCultureIgnoreCase) Then
-                                Me.adk = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(acz, StringComparison.InvariantCultureIgnoreCase)) & Me.ada
+                            If collectState.csj.Url.EndsWith(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
+                                Me.adk = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase)) & Me.ada
                             Else
                                 Me.adk = collectState.csj.Url & Me.ada
                             End If
