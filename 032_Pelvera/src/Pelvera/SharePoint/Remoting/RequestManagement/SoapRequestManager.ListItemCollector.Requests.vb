@@ -45,7 +45,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Friend acx As Hashtable
             Private _folderUrl As String
             Private _serverRelativeUrl As String
-            Private ada As String
+            Private _rootFolder As String
             Private adb As Integer
             Private adc As Integer
             Private ade As Integer
@@ -191,12 +191,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' A missing RootFolder, ServerTemplate or BaseType attribute, or a
                         ' non-numeric template or type, ends up in the outer handler.
                         listElement = Me._requestManager.Soap.FetchListXml(collectState.csj.Url, collectState.csj.ListGuid, "", False)
-                        Me.ada = listElement.Attributes("RootFolder").Value
+                        Me._rootFolder = listElement.Attributes("RootFolder").Value
                         Me._serverTemplate = CInt(listElement.Attributes("ServerTemplate").Value)
                         Me.adj = CInt(listElement.Attributes("BaseType").Value)
                         ' An empty relative URL means the query targets the list's root folder.
                         If collectState.csj.RelativeUrl = String.Empty Then
-                            _folderUrl = ada
+                            _folderUrl = _rootFolder
                         End If
                         If collectState.csj.CollectResultType = RequestResultType.DataRow Then
                             Me.acx = New Hashtable()
@@ -411,9 +411,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
                             ' Url.
                             If collectState.csj.Url.EndsWith(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
-                                Me.adk = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase)) & Me.ada
+                                Me.adk = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase)) & Me._rootFolder
                             Else
-                                Me.adk = collectState.csj.Url & Me.ada
+                                Me.adk = collectState.csj.Url & Me._rootFolder
                             End If
                         Catch ex As Exception
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing list url", ex.Message)
