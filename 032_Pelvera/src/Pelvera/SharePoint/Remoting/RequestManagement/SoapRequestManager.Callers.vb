@@ -247,7 +247,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 ''' <summary>Keeps the schema of this collection in the collector's cache for the next request on the list.</summary>
                 Friend Sub csl()
-                    Dim cache As ListItemCollectorCache = csk.acf
+                    Dim cache As ListItemCollectorCache = csk._collectorCache
                     cache.CachedUrl = csj.Url
                     cache.CachedListGuid = csj.ListGuid
                     cache.CachedFieldTypes = csk.acx

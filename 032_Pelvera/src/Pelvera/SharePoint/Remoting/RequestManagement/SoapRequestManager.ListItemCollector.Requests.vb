@@ -10,10 +10,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class ListItemCollector
             Implements IDisposable
             ''' <summary>
-            ''' When acf is set, this collector may take over its field map (adv), lookup list (adu)
+            ''' When _collectorCache is set, this collector may take over its field map (adv), lookup list (adu)
             ''' and field batches (FieldBatches) instead of reading the list schema itself.
             ''' </summary>
-            Private acf As SoapRequestManager.ListItemCollectorCache
+            Private _collectorCache As SoapRequestManager.ListItemCollectorCache
 
             Private _collectRequest As IListItemCollectRequest
             Private _requestManager As HttpRequestManager
@@ -255,7 +255,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     End Try
                                 Next
                             Next
-                        ElseIf Me.acf Is Nothing OrElse Not Me.acf.adw(collectState.csj, _viewFieldsNode) Then
+                        ElseIf Me._collectorCache Is Nothing OrElse Not Me._collectorCache.adw(collectState.csj, _viewFieldsNode) Then
                             acx = New Hashtable()
                             Dim fieldsElement As XmlElement
                             fieldsElement = listElement("Fields")
@@ -292,8 +292,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Next
                             Next
                         Else
-                            Me.acx = Me.acf.adv
-                            Me.adf = Me.acf.adu
+                            Me.acx = Me._collectorCache.adv
+                            Me.adf = Me._collectorCache.adu
                             reuseParentSchema = True
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
@@ -305,7 +305,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me.ade = Me.adf.Count
                             ' A child in non-DataRow mode that reuses the parent schema also
                             ' shares the parent's batches.
-                            If Me.acf Is Nothing OrElse collectState.csj.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
+                            If Me._collectorCache Is Nothing OrElse collectState.csj.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
                                 If Me.ade > Me._requestManager.ListViewLookupThreshold Then
                                     ' Only when there are more lookups than
                                     ' ListViewLookupThreshold are they split across several
@@ -364,14 +364,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Me.FieldBatches.Add(otherFields.ToString())
                                 End If
 
-                                If Me.acf IsNot Nothing AndAlso collectState.csj.CollectResultType = RequestResultType.RawXml Then
+                                If Me._collectorCache IsNot Nothing AndAlso collectState.csj.CollectResultType = RequestResultType.RawXml Then
                                     Dim collectActions As Action() = {AddressOf collectState.csl}
                                     ' Parallel.Invoke returns only after csl finishes, so the
                                     ' first request waits for it.
                                     Parallel.Invoke(collectActions)
                                 End If
                             Else
-                                Me.FieldBatches = Me.acf.FieldBatches
+                                Me.FieldBatches = Me._collectorCache.FieldBatches
                             End If
 
                             ' Sending starts from the first batch.
