@@ -250,7 +250,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Dim cache As ListItemCollectorCache = csk._collectorCache
                     cache.CachedUrl = csj.Url
                     cache.CachedListGuid = csj.ListGuid
-                    cache.CachedFieldTypes = csk.acx
+                    cache.CachedFieldTypes = csk._fieldTypes
                     cache.CachedFolders = csk.adf
                     cache.CachedItems = csk.FieldBatches
                 End Sub

@@ -42,7 +42,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' Maps each matched field's internal name to its field type. Hashtable.Add throws on a
             ''' name that is already present.
             ''' </summary>
-            Friend acx As Hashtable
+            Friend _fieldTypes As Hashtable
             Private _folderUrl As String
             Private _serverRelativeUrl As String
             Private _rootFolder As String
@@ -199,7 +199,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             _folderUrl = _rootFolder
                         End If
                         If collectState.csj.CollectResultType = RequestResultType.DataRow Then
-                            Me.acx = New Hashtable()
+                            Me._fieldTypes = New Hashtable()
                             Me._fieldsTable = New DataTable("MetadataSchema")
                             Me._fieldsTable.Columns.Add("InternalName")
                             Me._fieldsTable.Columns.Add("DisplayName")
@@ -230,7 +230,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", internalName, "The Self lookup field doesn't have the FieldRef value.")
                                                 End If
                                             End If
-                                            ' The schema row is added before acx.Add and
+                                            ' The schema row is added before _fieldTypes.Add and
                                             ' Columns.Add. If either throws, for example on a
                                             ' field listed twice, the row remains without a column
                                             ' and the count check below reports the mismatch.
@@ -239,7 +239,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             Me._fieldRow("DisplayName") = displayName
                                             Me._fieldRow("Type") = fieldType
                                             Me._fieldsTable.Rows.Add(Me._fieldRow)
-                                            Me.acx.Add(internalName, fieldType)
+                                            Me._fieldTypes.Add(internalName, fieldType)
                                             Me._metadataPropertiesTable.Columns.Add(internalName)
                                             ' Lookups, and fields of the types iv accepts, are
                                             ' batched separately from the other fields.
@@ -256,7 +256,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Next
                             Next
                         ElseIf Me._collectorCache Is Nothing OrElse Not Me._collectorCache.adw(collectState.csj, _viewFieldsNode) Then
-                            acx = New Hashtable()
+                            _fieldTypes = New Hashtable()
                             Dim fieldsElement As XmlElement
                             fieldsElement = listElement("Fields")
                             For Each fieldElement As XmlElement In fieldsElement.ChildNodes
@@ -278,7 +278,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", internalName, "The Self lookup field doesn't have the FieldRef value.")
                                                 End If
                                             End If
-                                            acx.Add(internalName, fieldType)
+                                            _fieldTypes.Add(internalName, fieldType)
                                             If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
                                                 Me.adf.Add(internalName)
                                                 If hasFieldRef AndAlso Not String.IsNullOrEmpty(schemaLookupFieldRef) Then
@@ -292,7 +292,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Next
                             Next
                         Else
-                            Me.acx = Me._collectorCache.adv
+                            Me._fieldTypes = Me._collectorCache.adv
                             Me.adf = Me._collectorCache.adu
                             reuseParentSchema = True
                         End If
@@ -310,7 +310,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     ' Only when there are more lookups than
                                     ' ListViewLookupThreshold are they split across several
                                     ' requests.
-                                    For Each fieldName As String In acx.Keys
+                                    For Each fieldName As String In _fieldTypes.Keys
                                         If Not Me.adf.Contains(fieldName) Then
                                             otherFields.Append(String.Concat("<FieldRef Name='", fieldName, "' />"))
                                         End If
@@ -358,7 +358,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Else
                                     ' Single batch with every matched field. Hashtable order is
                                     ' unspecified, so the refs do not follow schema order.
-                                    For Each fieldName As String In acx.Keys
+                                    For Each fieldName As String In _fieldTypes.Keys
                                         otherFields.Append(String.Concat("<FieldRef Name='", fieldName, "' />"))
                                     Next
                                     Me.FieldBatches.Add(otherFields.ToString())
