@@ -251,7 +251,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     cache.CachedUrl = csj.Url
                     cache.CachedListGuid = csj.ListGuid
                     cache.CachedFieldTypes = csk._fieldTypes
-                    cache.CachedFolders = csk.adf
+                    cache.CachedFolders = csk._lookupFields
                     cache.CachedItems = csk.FieldBatches
                 End Sub
             End Class

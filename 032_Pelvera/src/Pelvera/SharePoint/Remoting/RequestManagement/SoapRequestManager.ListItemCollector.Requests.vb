@@ -53,7 +53,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' Internal names of matched fields that are lookups or whose type
             ''' HttpRequestManager.iv accepts. These are the fields that get split into batches.
             ''' </summary>
-            Friend adf As List(Of String)
+            Friend _lookupFields As List(Of String)
             ''' <summary>
             ''' For Self lookups, maps the lookup's internal name to its FieldRef, so both are
             ''' always put in the same batch.
@@ -244,7 +244,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             ' Lookups, and fields of the types iv accepts, are
                                             ' batched separately from the other fields.
                                             If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
-                                                Me.adf.Add(internalName)
+                                                Me._lookupFields.Add(internalName)
                                                 If hasFieldRef AndAlso Not String.IsNullOrEmpty(rowLookupFieldRef) Then
                                                     Me.adg.Add(internalName, rowLookupFieldRef)
                                                 End If
@@ -280,7 +280,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             End If
                                             _fieldTypes.Add(internalName, fieldType)
                                             If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
-                                                Me.adf.Add(internalName)
+                                                Me._lookupFields.Add(internalName)
                                                 If hasFieldRef AndAlso Not String.IsNullOrEmpty(schemaLookupFieldRef) Then
                                                     Me.adg.Add(internalName, schemaLookupFieldRef)
                                                 End If
@@ -293,7 +293,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Next
                         Else
                             Me._fieldTypes = Me._collectorCache.adv
-                            Me.adf = Me._collectorCache.adu
+                            Me._lookupFields = Me._collectorCache.adu
                             reuseParentSchema = True
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
@@ -302,7 +302,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
                         Else
                             Dim otherFields As New StringBuilder
-                            Me.ade = Me.adf.Count
+                            Me.ade = Me._lookupFields.Count
                             ' A child in non-DataRow mode that reuses the parent schema also
                             ' shares the parent's batches.
                             If Me._collectorCache Is Nothing OrElse collectState.csj.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
@@ -311,7 +311,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     ' ListViewLookupThreshold are they split across several
                                     ' requests.
                                     For Each fieldName As String In _fieldTypes.Keys
-                                        If Not Me.adf.Contains(fieldName) Then
+                                        If Not Me._lookupFields.Contains(fieldName) Then
                                             otherFields.Append(String.Concat("<FieldRef Name='", fieldName, "' />"))
                                         End If
                                     Next
@@ -325,7 +325,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         Do
                                             Dim relatedField As String = String.Empty
                                             Dim chunkFull As Boolean = False
-                                            Dim lookupField As String = Me.adf.Item(lookupIndex)
+                                            Dim lookupField As String = Me._lookupFields.Item(lookupIndex)
                                             If Me.adg.TryGetValue(lookupField, relatedField) Then
                                                 ' A Self lookup and its FieldRef go in together, and
                                                 ' only while the batch has fewer than 5 lookup refs.
