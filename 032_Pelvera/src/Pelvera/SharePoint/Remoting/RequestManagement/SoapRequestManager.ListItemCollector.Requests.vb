@@ -58,7 +58,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' For Self lookups, maps the lookup's internal name to its FieldRef, so both are
             ''' always put in the same batch.
             ''' </summary>
-            Friend adg As Dictionary(Of String, String)
+            Friend _selfLookupFieldRefs As Dictionary(Of String, String)
             ''' <summary>
             ''' One ViewFields inner XML string per request. SendCollectListItemRequest sends entry
             ''' adh.
@@ -246,7 +246,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
                                                 Me._lookupFields.Add(internalName)
                                                 If hasFieldRef AndAlso Not String.IsNullOrEmpty(rowLookupFieldRef) Then
-                                                    Me.adg.Add(internalName, rowLookupFieldRef)
+                                                    Me._selfLookupFieldRefs.Add(internalName, rowLookupFieldRef)
                                                 End If
                                             End If
                                         End If
@@ -282,7 +282,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
                                                 Me._lookupFields.Add(internalName)
                                                 If hasFieldRef AndAlso Not String.IsNullOrEmpty(schemaLookupFieldRef) Then
-                                                    Me.adg.Add(internalName, schemaLookupFieldRef)
+                                                    Me._selfLookupFieldRefs.Add(internalName, schemaLookupFieldRef)
                                                 End If
                                             End If
                                         End If
@@ -326,7 +326,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             Dim relatedField As String = String.Empty
                                             Dim chunkFull As Boolean = False
                                             Dim lookupField As String = Me._lookupFields.Item(lookupIndex)
-                                            If Me.adg.TryGetValue(lookupField, relatedField) Then
+                                            If Me._selfLookupFieldRefs.TryGetValue(lookupField, relatedField) Then
                                                 ' A Self lookup and its FieldRef go in together, and
                                                 ' only while the batch has fewer than 5 lookup refs.
                                                 ' Otherwise the batch is closed and the same lookup
