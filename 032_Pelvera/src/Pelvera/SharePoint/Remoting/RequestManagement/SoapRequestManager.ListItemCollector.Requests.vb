@@ -47,7 +47,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _serverRelativeUrl As String
             Private _rootFolder As String
             Private adb As Integer
-            Private adc As Integer
+            Private _collectedItemCount As Integer
             Private ade As Integer
             ''' <summary>
             ''' Internal names of matched fields that are lookups or whose type
@@ -432,7 +432,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me._metadataSet.Tables.Add(Me._metadataPropertiesTable)
                     End If
                     Me.adb = 0
-                    Me.adc = 0
+                    Me._collectedItemCount = 0
                     ' The handler is attached before the first send, so the completion of that
                     ' call reaches adr.
                     AddHandler _listsService.GetListItemsCompleted, AddressOf adr
@@ -468,17 +468,17 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                 Catch exWebErr As System.Net.WebException
                     ' A WebException at this point is logged together with its status, the item
-                    ' count adc, the query options and the batch that was being sent.
+                    ' count _collectedItemCount, the query options and the batch that was being sent.
                     Me.adm = False
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Message)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Status.ToString())
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me.adc & "] items")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._collectedItemCount & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me._viewFieldsNode.InnerXml)
                 Catch ex As Exception
                     Me.adm = False
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", ex.Message)
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me.adc & "] items")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._collectedItemCount & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me._viewFieldsNode.InnerXml)
                 End Try
