@@ -48,7 +48,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _rootFolder As String
             Private adb As Integer
             Private _collectedItemCount As Integer
-            Private ade As Integer
+            Private _lookupFieldCount As Integer
             ''' <summary>
             ''' Internal names of matched fields that are lookups or whose type
             ''' HttpRequestManager.iv accepts. These are the fields that get split into batches.
@@ -302,11 +302,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
                         Else
                             Dim otherFields As New StringBuilder
-                            Me.ade = Me._lookupFields.Count
+                            Me._lookupFieldCount = Me._lookupFields.Count
                             ' A child in non-DataRow mode that reuses the parent schema also
                             ' shares the parent's batches.
                             If Me._collectorCache Is Nothing OrElse collectState.csj.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
-                                If Me.ade > Me._requestManager.ListViewLookupThreshold Then
+                                If Me._lookupFieldCount > Me._requestManager.ListViewLookupThreshold Then
                                     ' Only when there are more lookups than
                                     ' ListViewLookupThreshold are they split across several
                                     ' requests.
@@ -316,7 +316,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         End If
                                     Next
 
-                                    If Me.ade > 0 Then
+                                    If Me._lookupFieldCount > 0 Then
                                         Dim lookupIndex As Integer = 0
                                         ' Only the first batch starts with the non-lookup fields.
                                         ' After chunk.Clear() the later batches hold lookups only.
@@ -348,12 +348,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             ' A to E. Batch 1 holds the other fields plus A, B and
                                             ' C. Batch 2 holds D and E. A pair can push a batch
                                             ' one ref past the threshold.
-                                            If chunkCount >= Me._requestManager.ListViewLookupThreshold OrElse lookupIndex >= Me.ade OrElse chunkFull Then
+                                            If chunkCount >= Me._requestManager.ListViewLookupThreshold OrElse lookupIndex >= Me._lookupFieldCount OrElse chunkFull Then
                                                 FieldBatches.Add(chunk.ToString())
                                                 chunk.Clear()
                                                 chunkCount = 0
                                             End If
-                                        Loop While Me.ade > lookupIndex
+                                        Loop While Me._lookupFieldCount > lookupIndex
                                     End If
                                 Else
                                     ' Single batch with every matched field. Hashtable order is
