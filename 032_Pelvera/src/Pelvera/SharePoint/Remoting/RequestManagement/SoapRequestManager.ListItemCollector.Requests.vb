@@ -61,14 +61,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Friend _selfLookupFieldRefs As Dictionary(Of String, String)
             ''' <summary>
             ''' One ViewFields inner XML string per request. SendCollectListItemRequest sends entry
-            ''' adh.
+            ''' _nextBatchIndex.
             ''' </summary>
             Friend FieldBatches As List(Of String)
 
             ''' <summary>
-            ''' adh is the index of the next batch to send. adi holds the batch count.
+            ''' _nextBatchIndex is the index of the next batch to send. adi holds the batch count.
             ''' </summary>
-            Private adh As Integer
+            Private _nextBatchIndex As Integer
             Private adi As Integer
             Private _serverTemplate As Integer
 
@@ -297,7 +297,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             reuseParentSchema = True
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
-                        ' mismatch no batches are built and adh and adi are left unchanged.
+                        ' mismatch no batches are built and _nextBatchIndex and adi are left unchanged.
                         If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me._metadataPropertiesTable.Columns.Count <> Me._fieldsTable.Rows.Count Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
                         Else
@@ -375,7 +375,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             End If
 
                             ' Sending starts from the first batch.
-                            Me.adh = 0
+                            Me._nextBatchIndex = 0
                             Me.adi = Me.FieldBatches.Count
                         End If
 
@@ -446,7 +446,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             End Sub
 
             ''' <summary>
-            ''' Sends batch adh asynchronously. Exceptions here are logged and not rethrown, and adm
+            ''' Sends batch _nextBatchIndex asynchronously. Exceptions here are logged and not rethrown, and adm
             ''' is set to False.
             ''' </summary>
             Private Sub SendCollectListItemRequest()
@@ -454,7 +454,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Try
                     ' The batch replaces the view fields before the cancel check. An empty FieldBatches
                     ' throws here and goes to the general handler.
-                    Me._viewFieldsNode.InnerXml = Me.FieldBatches(adh)
+                    Me._viewFieldsNode.InnerXml = Me.FieldBatches(_nextBatchIndex)
                     If Me._requestManager.CancelRequested Then
                         Me.CancelCollect()
                         Return
@@ -474,13 +474,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Status.ToString())
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._collectedItemCount & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me._viewFieldsNode.InnerXml)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me._nextBatchIndex, Me._viewFieldsNode.InnerXml)
                 Catch ex As Exception
                     Me.adm = False
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", ex.Message)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._collectedItemCount & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me._viewFieldsNode.InnerXml)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me._nextBatchIndex, Me._viewFieldsNode.InnerXml)
                 End Try
             End Sub
 
