@@ -66,10 +66,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Friend FieldBatches As List(Of String)
 
             ''' <summary>
-            ''' _nextBatchIndex is the index of the next batch to send. adi holds the batch count.
+            ''' _nextBatchIndex is the index of the next batch to send. _batchCount holds the batch count.
             ''' </summary>
             Private _nextBatchIndex As Integer
-            Private adi As Integer
+            Private _batchCount As Integer
             Private _serverTemplate As Integer
 
             Private adj As Integer
@@ -297,7 +297,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             reuseParentSchema = True
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
-                        ' mismatch no batches are built and _nextBatchIndex and adi are left unchanged.
+                        ' mismatch no batches are built and _nextBatchIndex and _batchCount are left unchanged.
                         If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me._metadataPropertiesTable.Columns.Count <> Me._fieldsTable.Rows.Count Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
                         Else
@@ -376,7 +376,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                             ' Sending starts from the first batch.
                             Me._nextBatchIndex = 0
-                            Me.adi = Me.FieldBatches.Count
+                            Me._batchCount = Me.FieldBatches.Count
                         End If
 
                         Me._regionalSettingsNode = listElement("RegionalSettings")
