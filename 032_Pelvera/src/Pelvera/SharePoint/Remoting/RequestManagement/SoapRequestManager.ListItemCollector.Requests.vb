@@ -72,7 +72,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _batchCount As Integer
             Private _serverTemplate As Integer
 
-            Private adj As Integer
+            Private _baseType As Integer
             Private adk As String
             Private adl As String
 
@@ -193,7 +193,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         listElement = Me._requestManager.Soap.FetchListXml(collectState.csj.Url, collectState.csj.ListGuid, "", False)
                         Me._rootFolder = listElement.Attributes("RootFolder").Value
                         Me._serverTemplate = CInt(listElement.Attributes("ServerTemplate").Value)
-                        Me.adj = CInt(listElement.Attributes("BaseType").Value)
+                        Me._baseType = CInt(listElement.Attributes("BaseType").Value)
                         ' An empty relative URL means the query targets the list's root folder.
                         If collectState.csj.RelativeUrl = String.Empty Then
                             _folderUrl = _rootFolder
