@@ -73,7 +73,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _serverTemplate As Integer
 
             Private _baseType As Integer
-            Private adk As String
+            Private _listUrl As String
             Private adl As String
 
             Private adm As Boolean
@@ -411,9 +411,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
                             ' Url.
                             If collectState.csj.Url.EndsWith(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
-                                Me.adk = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase)) & Me._rootFolder
+                                Me._listUrl = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase)) & Me._rootFolder
                             Else
-                                Me.adk = collectState.csj.Url & Me._rootFolder
+                                Me._listUrl = collectState.csj.Url & Me._rootFolder
                             End If
                         Catch ex As Exception
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing list url", ex.Message)
