@@ -74,7 +74,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Private _baseType As Integer
             Private _listUrl As String
-            Private adl As String
+            Private _extraQueryOptions As String
 
             Private adm As Boolean
             Private _collectStartTime As DateTime
@@ -105,7 +105,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Me._queryNode = _queryDocument.CreateElement("Query")
                     ' Default query content. It stays in place when no ViewQuery is given.
                     _queryNode.InnerXml = "all"
-                    adl = ""
+                    _extraQueryOptions = ""
                     Me._viewFieldsNode = Nothing
                     If collectState.csj.ViewQuery IsNot Nothing Then
                         Try
@@ -127,23 +127,23 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Me._viewFieldsNode = Me._queryDocument.CreateElement("ViewFields")
                                 Me._viewFieldsNode.InnerXml = collectState.csj.ViewQuery.ViewFields
                             End If
-                            ' adl collects option fragments. They go into QueryOptions after the
+                            ' _extraQueryOptions collects option fragments. They go into QueryOptions after the
                             ' Folder element.
                             If collectState.csj.ViewQuery.DatesInUTC Then
-                                adl = adl & "<DateInUtc>TRUE</DateInUtc>"
+                                _extraQueryOptions = _extraQueryOptions & "<DateInUtc>TRUE</DateInUtc>"
                             End If
                             ' Scope is only set when _collectRequest has no view GUID.
                             If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
                                 If collectState.csj.ViewQuery.RecursiveScope Then
-                                    adl = adl & "<ViewAttributes Scope=""Recursive"" />"
+                                    _extraQueryOptions = _extraQueryOptions & "<ViewAttributes Scope=""Recursive"" />"
                                 Else
-                                    adl = adl & "<ViewAttributes Scope=""Default"" />"
+                                    _extraQueryOptions = _extraQueryOptions & "<ViewAttributes Scope=""Default"" />"
                                 End If
                             End If
                             If collectState.csj.ViewQuery.IncludeMandatoryColumns Then
-                                adl = adl & "<IncludeMandatoryColumns>TRUE</IncludeMandatoryColumns>"
+                                _extraQueryOptions = _extraQueryOptions & "<IncludeMandatoryColumns>TRUE</IncludeMandatoryColumns>"
                             Else
-                                adl = adl & "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>"
+                                _extraQueryOptions = _extraQueryOptions & "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>"
                             End If
                         Catch ex As Exception
                             ' Any failure leaves the options built so far and carries on.
@@ -404,8 +404,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 _folderUrl = _folderUrl.Substring(1)
                             End If
                         End If
-                        ' Folder comes first, followed by the options from adl.
-                        Me._queryOptionsNode.InnerXml &= "<Folder>" & System.Security.SecurityElement.Escape(_folderUrl) & "</Folder>" & Me.adl
+                        ' Folder comes first, followed by the options from _extraQueryOptions.
+                        Me._queryOptionsNode.InnerXml &= "<Folder>" & System.Security.SecurityElement.Escape(_folderUrl) & "</Folder>" & Me._extraQueryOptions
                         Try
                             ' When Url ends with the site path, that path is cut off before
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
