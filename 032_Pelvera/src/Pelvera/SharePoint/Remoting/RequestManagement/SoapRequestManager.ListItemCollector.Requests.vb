@@ -76,7 +76,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private _listUrl As String
             Private _extraQueryOptions As String
 
-            Private adm As Boolean
+            Private _requestPending As Boolean
             Private _collectStartTime As DateTime
 
             ''' <summary>
@@ -446,7 +446,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             End Sub
 
             ''' <summary>
-            ''' Sends batch _nextBatchIndex asynchronously. Exceptions here are logged and not rethrown, and adm
+            ''' Sends batch _nextBatchIndex asynchronously. Exceptions here are logged and not rethrown, and _requestPending
             ''' is set to False.
             ''' </summary>
             Private Sub SendCollectListItemRequest()
@@ -469,14 +469,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Catch exWebErr As System.Net.WebException
                     ' A WebException at this point is logged together with its status, the item
                     ' count _collectedItemCount, the query options and the batch that was being sent.
-                    Me.adm = False
+                    Me._requestPending = False
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Message)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Status.ToString())
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._collectedItemCount & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me._nextBatchIndex, Me._viewFieldsNode.InnerXml)
                 Catch ex As Exception
-                    Me.adm = False
+                    Me._requestPending = False
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", ex.Message)
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._collectedItemCount & "] items")
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me._queryOptionsNode.InnerXml & "]")
