@@ -276,7 +276,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Private Partial Class ListItemCollectorCache
 
-            Friend Function adw(ByVal request As IListItemCollectRequest, ByVal viewFieldsNode As Xml.XmlElement) As Boolean
+            Friend Function MatchesRequest(ByVal request As IListItemCollectRequest, ByVal viewFieldsNode As Xml.XmlElement) As Boolean
                 Return MatchCache(request, viewFieldsNode)
             End Function
 

@@ -255,7 +255,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     End Try
                                 Next
                             Next
-                        ElseIf Me._collectorCache Is Nothing OrElse Not Me._collectorCache.adw(collectState.csj, _viewFieldsNode) Then
+                        ElseIf Me._collectorCache Is Nothing OrElse Not Me._collectorCache.MatchesRequest(collectState.csj, _viewFieldsNode) Then
                             _fieldTypes = New Hashtable()
                             Dim fieldsElement As XmlElement
                             fieldsElement = listElement("Fields")
