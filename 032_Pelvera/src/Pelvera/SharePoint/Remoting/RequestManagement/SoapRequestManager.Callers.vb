@@ -280,7 +280,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Return MatchCache(request, viewFieldsNode)
             End Function
 
-            Friend ReadOnly Property adv() As Hashtable
+            Friend ReadOnly Property FieldMap() As Hashtable
                 Get
                     Return CachedFieldTypes
                 End Get

@@ -10,7 +10,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class ListItemCollector
             Implements IDisposable
             ''' <summary>
-            ''' When _collectorCache is set, this collector may take over its field map (adv), lookup list (adu)
+            ''' When _collectorCache is set, this collector may take over its field map (FieldMap), lookup list (adu)
             ''' and field batches (FieldBatches) instead of reading the list schema itself.
             ''' </summary>
             Private _collectorCache As SoapRequestManager.ListItemCollectorCache
@@ -292,7 +292,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Next
                             Next
                         Else
-                            Me._fieldTypes = Me._collectorCache.adv
+                            Me._fieldTypes = Me._collectorCache.FieldMap
                             Me._lookupFields = Me._collectorCache.adu
                             reuseParentSchema = True
                         End If
