@@ -286,7 +286,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End Get
             End Property
 
-            Friend ReadOnly Property adu() As List(Of String)
+            Friend ReadOnly Property LookupFields() As List(Of String)
                 Get
                     Return CachedFolders
                 End Get

@@ -10,7 +10,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class ListItemCollector
             Implements IDisposable
             ''' <summary>
-            ''' When _collectorCache is set, this collector may take over its field map (FieldMap), lookup list (adu)
+            ''' When _collectorCache is set, this collector may take over its field map (FieldMap), lookup list (LookupFields)
             ''' and field batches (FieldBatches) instead of reading the list schema itself.
             ''' </summary>
             Private _collectorCache As SoapRequestManager.ListItemCollectorCache
@@ -293,7 +293,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Next
                         Else
                             Me._fieldTypes = Me._collectorCache.FieldMap
-                            Me._lookupFields = Me._collectorCache.adu
+                            Me._lookupFields = Me._collectorCache.LookupFields
                             reuseParentSchema = True
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
