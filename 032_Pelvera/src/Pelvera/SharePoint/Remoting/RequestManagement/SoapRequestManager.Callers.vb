@@ -241,7 +241,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class ListItemCollector
 
             ''' <summary>State of one list item collection: the request and the collector serving it.</summary>
-            Private NotInheritable Class bl
+            Private NotInheritable Class ItemCollectState
                 Friend csj As IListItemCollectRequest
                 Friend csk As ListItemCollector
 

@@ -87,7 +87,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private Sub CollectListItem(ByVal request As IListItemCollectRequest, Optional ByVal flag As Boolean = True)
                 Dim rowLookupFieldRef As String
                 Dim schemaLookupFieldRef As String
-                Dim collectState As New bl
+                Dim collectState As New ItemCollectState
                 collectState.csj = request
                 collectState.csk = Me
                 Dim reuseParentSchema As Boolean
