@@ -242,14 +242,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             ''' <summary>State of one list item collection: the request and the collector serving it.</summary>
             Private NotInheritable Class ItemCollectState
-                Friend csj As IListItemCollectRequest
+                Friend ItemRequest As IListItemCollectRequest
                 Friend csk As ListItemCollector
 
                 ''' <summary>Keeps the schema of this collection in the collector's cache for the next request on the list.</summary>
                 Friend Sub csl()
                     Dim cache As ListItemCollectorCache = csk._collectorCache
-                    cache.CachedUrl = csj.Url
-                    cache.CachedListGuid = csj.ListGuid
+                    cache.CachedUrl = ItemRequest.Url
+                    cache.CachedListGuid = ItemRequest.ListGuid
                     cache.CachedFieldTypes = csk._fieldTypes
                     cache.CachedFolders = csk._lookupFields
                     cache.CachedItems = csk.FieldBatches

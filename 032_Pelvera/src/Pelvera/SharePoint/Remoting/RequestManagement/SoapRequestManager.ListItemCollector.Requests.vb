@@ -88,7 +88,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Dim rowLookupFieldRef As String
                 Dim schemaLookupFieldRef As String
                 Dim collectState As New ItemCollectState
-                collectState.csj = request
+                collectState.ItemRequest = request
                 collectState.csk = Me
                 Dim reuseParentSchema As Boolean
                 reuseParentSchema = False
@@ -99,48 +99,48 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me._resultItemsDocument.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
                 Me._resultItemsNode = Me._resultItemsDocument.CreateElement("ResultItems")
                 _collectStartTime = DateTime.Now
-                _folderUrl = collectState.csj.RelativeUrl
-                collectState.csj.OnPrepareCollect()
+                _folderUrl = collectState.ItemRequest.RelativeUrl
+                collectState.ItemRequest.OnPrepareCollect()
                 Try
                     Me._queryNode = _queryDocument.CreateElement("Query")
                     ' Default query content. It stays in place when no ViewQuery is given.
                     _queryNode.InnerXml = "all"
                     _extraQueryOptions = ""
                     Me._viewFieldsNode = Nothing
-                    If collectState.csj.ViewQuery IsNot Nothing Then
+                    If collectState.ItemRequest.ViewQuery IsNot Nothing Then
                         Try
-                            If collectState.csj.ViewQuery.Query Is Nothing OrElse collectState.csj.ViewQuery.Query.Trim() = String.Empty Then
+                            If collectState.ItemRequest.ViewQuery.Query Is Nothing OrElse collectState.ItemRequest.ViewQuery.Query.Trim() = String.Empty Then
                                 _queryNode.InnerXml = "all"
-                                If collectState.csj.CollectResultType = RequestResultType.RawXml Then
+                                If collectState.ItemRequest.CollectResultType = RequestResultType.RawXml Then
                                     ' With raw XML results and no query, the default is replaced
                                     ' by a filter on an empty DocIcon value.
                                     _queryNode.InnerXml = "<Where><Eq><FieldRef Name='DocIcon'/><Value Type='Text'></Value></Eq></Where>"
                                 End If
                             Else
-                                _queryNode.InnerXml = collectState.csj.ViewQuery.Query
+                                _queryNode.InnerXml = collectState.ItemRequest.ViewQuery.Query
                             End If
-                            If Not String.IsNullOrWhiteSpace(collectState.csj.ViewQuery.ViewFields) Then
+                            If Not String.IsNullOrWhiteSpace(collectState.ItemRequest.ViewQuery.ViewFields) Then
                                 ' The caller's fields are loaded twice. _viewFieldsNode is the element that
                                 ' gets sent, and _viewFieldsCopy is a copy built through _viewFieldsDocument.
                                 Me._viewFieldsCopy = Me._viewFieldsDocument.CreateNode(XmlNodeType.Element, "ViewFields", "")
-                                _viewFieldsCopy.InnerXml = collectState.csj.ViewQuery.ViewFields
+                                _viewFieldsCopy.InnerXml = collectState.ItemRequest.ViewQuery.ViewFields
                                 Me._viewFieldsNode = Me._queryDocument.CreateElement("ViewFields")
-                                Me._viewFieldsNode.InnerXml = collectState.csj.ViewQuery.ViewFields
+                                Me._viewFieldsNode.InnerXml = collectState.ItemRequest.ViewQuery.ViewFields
                             End If
                             ' _extraQueryOptions collects option fragments. They go into QueryOptions after the
                             ' Folder element.
-                            If collectState.csj.ViewQuery.DatesInUTC Then
+                            If collectState.ItemRequest.ViewQuery.DatesInUTC Then
                                 _extraQueryOptions = _extraQueryOptions & "<DateInUtc>TRUE</DateInUtc>"
                             End If
                             ' Scope is only set when _collectRequest has no view GUID.
                             If Me._collectRequest.ViewGuid.Equals(Guid.Empty) Then
-                                If collectState.csj.ViewQuery.RecursiveScope Then
+                                If collectState.ItemRequest.ViewQuery.RecursiveScope Then
                                     _extraQueryOptions = _extraQueryOptions & "<ViewAttributes Scope=""Recursive"" />"
                                 Else
                                     _extraQueryOptions = _extraQueryOptions & "<ViewAttributes Scope=""Default"" />"
                                 End If
                             End If
-                            If collectState.csj.ViewQuery.IncludeMandatoryColumns Then
+                            If collectState.ItemRequest.ViewQuery.IncludeMandatoryColumns Then
                                 _extraQueryOptions = _extraQueryOptions & "<IncludeMandatoryColumns>TRUE</IncludeMandatoryColumns>"
                             Else
                                 _extraQueryOptions = _extraQueryOptions & "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>"
@@ -151,13 +151,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End Try
                     End If
                     ' The view's own fields are fetched only when the caller gave none.
-                    If Me._viewFieldsNode Is Nothing AndAlso Not collectState.csj.ViewGuid.Equals(Guid.Empty) Then
+                    If Me._viewFieldsNode Is Nothing AndAlso Not collectState.ItemRequest.ViewGuid.Equals(Guid.Empty) Then
                         Try
                             Me._viewsService = New ViewManagement.Views()
-                            _viewsService.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.View)
+                            _viewsService.Url = HttpRequestManager.GetManagementUrl(collectState.ItemRequest.Url, HttpRequestManager.SPWebServiceManagementName.View)
                             _viewsService.Credentials = Me._requestManager.Credentials
-                            Me._requestManager.AssociateCredentialConfiguration(_viewsService, collectState.csj.Url)
-                            _viewFieldsNode = _viewsService.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
+                            Me._requestManager.AssociateCredentialConfiguration(_viewsService, collectState.ItemRequest.Url)
+                            _viewFieldsNode = _viewsService.GetView(collectState.ItemRequest.ListGuid.ToString(), collectState.ItemRequest.ViewGuid.ToString())("ViewFields")
                             _viewFieldsCopy = _viewFieldsNode.CloneNode(True)
                         Catch exWebErr As SoapException
                             ' A SOAP fault falls back to the default fields below. Any other
@@ -184,21 +184,21 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' This proxy is kept. The asynchronous GetListItems calls and their
                         ' completion handler use it.
                         Me._listsService = New ListManagement.Lists()
-                        _listsService.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.List)
+                        _listsService.Url = HttpRequestManager.GetManagementUrl(collectState.ItemRequest.Url, HttpRequestManager.SPWebServiceManagementName.List)
                         _listsService.Credentials = Me._requestManager.Credentials
-                        _requestManager.AssociateCredentialConfiguration(_listsService, collectState.csj.Url)
+                        _requestManager.AssociateCredentialConfiguration(_listsService, collectState.ItemRequest.Url)
                         Dim listElement As XmlElement
                         ' A missing RootFolder, ServerTemplate or BaseType attribute, or a
                         ' non-numeric template or type, ends up in the outer handler.
-                        listElement = Me._requestManager.Soap.FetchListXml(collectState.csj.Url, collectState.csj.ListGuid, "", False)
+                        listElement = Me._requestManager.Soap.FetchListXml(collectState.ItemRequest.Url, collectState.ItemRequest.ListGuid, "", False)
                         Me._rootFolder = listElement.Attributes("RootFolder").Value
                         Me._serverTemplate = CInt(listElement.Attributes("ServerTemplate").Value)
                         Me._baseType = CInt(listElement.Attributes("BaseType").Value)
                         ' An empty relative URL means the query targets the list's root folder.
-                        If collectState.csj.RelativeUrl = String.Empty Then
+                        If collectState.ItemRequest.RelativeUrl = String.Empty Then
                             _folderUrl = _rootFolder
                         End If
-                        If collectState.csj.CollectResultType = RequestResultType.DataRow Then
+                        If collectState.ItemRequest.CollectResultType = RequestResultType.DataRow Then
                             Me._fieldTypes = New Hashtable()
                             Me._fieldsTable = New DataTable("MetadataSchema")
                             Me._fieldsTable.Columns.Add("InternalName")
@@ -255,7 +255,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     End Try
                                 Next
                             Next
-                        ElseIf Me._collectorCache Is Nothing OrElse Not Me._collectorCache.MatchesRequest(collectState.csj, _viewFieldsNode) Then
+                        ElseIf Me._collectorCache Is Nothing OrElse Not Me._collectorCache.MatchesRequest(collectState.ItemRequest, _viewFieldsNode) Then
                             _fieldTypes = New Hashtable()
                             Dim fieldsElement As XmlElement
                             fieldsElement = listElement("Fields")
@@ -298,14 +298,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
                         ' mismatch no batches are built and _nextBatchIndex and _batchCount are left unchanged.
-                        If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me._metadataPropertiesTable.Columns.Count <> Me._fieldsTable.Rows.Count Then
+                        If collectState.ItemRequest.CollectResultType = RequestResultType.DataRow AndAlso Me._metadataPropertiesTable.Columns.Count <> Me._fieldsTable.Rows.Count Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
                         Else
                             Dim otherFields As New StringBuilder
                             Me._lookupFieldCount = Me._lookupFields.Count
                             ' A child in non-DataRow mode that reuses the parent schema also
                             ' shares the parent's batches.
-                            If Me._collectorCache Is Nothing OrElse collectState.csj.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
+                            If Me._collectorCache Is Nothing OrElse collectState.ItemRequest.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
                                 If Me._lookupFieldCount > Me._requestManager.ListViewLookupThreshold Then
                                     ' Only when there are more lookups than
                                     ' ListViewLookupThreshold are they split across several
@@ -364,7 +364,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Me.FieldBatches.Add(otherFields.ToString())
                                 End If
 
-                                If Me._collectorCache IsNot Nothing AndAlso collectState.csj.CollectResultType = RequestResultType.RawXml Then
+                                If Me._collectorCache IsNot Nothing AndAlso collectState.ItemRequest.CollectResultType = RequestResultType.RawXml Then
                                     Dim collectActions As Action() = {AddressOf collectState.csl}
                                     ' Parallel.Invoke returns only after csl finishes, so the
                                     ' first request waits for it.
@@ -410,10 +410,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' When Url ends with the site path, that path is cut off before
                             ' RootFolder is appended. Otherwise RootFolder is appended to the full
                             ' Url.
-                            If collectState.csj.Url.EndsWith(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
-                                Me._listUrl = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase)) & Me._rootFolder
+                            If collectState.ItemRequest.Url.EndsWith(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
+                                Me._listUrl = collectState.ItemRequest.Url.Remove(collectState.ItemRequest.Url.LastIndexOf(_serverRelativeUrl, StringComparison.InvariantCultureIgnoreCase)) & Me._rootFolder
                             Else
-                                Me._listUrl = collectState.csj.Url & Me._rootFolder
+                                Me._listUrl = collectState.ItemRequest.Url & Me._rootFolder
                             End If
                         Catch ex As Exception
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing list url", ex.Message)
@@ -426,7 +426,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Thread.Sleep(10000)
                         Throw New RemotingException(If(exWebErr.Detail IsNot Nothing, exWebErr.Detail.InnerText, exWebErr.Message), exWebErr)
                     End Try
-                    If collectState.csj.CollectResultType = RequestResultType.DataRow Then
+                    If collectState.ItemRequest.CollectResultType = RequestResultType.DataRow Then
                         Me._metadataSet = New DataSet("Metadata")
                         Me._metadataSet.Tables.Add(Me._fieldsTable)
                         Me._metadataSet.Tables.Add(Me._metadataPropertiesTable)
@@ -438,7 +438,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     AddHandler _listsService.GetListItemsCompleted, AddressOf adr
                     SendCollectListItemRequest()
                 Catch ex As Exception
-                    Dim details As String = collectState.csj.Url & ", " & collectState.csj.RelativeUrl & ", " & _folderUrl & ", " & _queryNode.OuterXml
+                    Dim details As String = collectState.ItemRequest.Url & ", " & collectState.ItemRequest.RelativeUrl & ", " & _folderUrl & ", " & _queryNode.OuterXml
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", details)
                     Thread.Sleep(10000)
                     Throw New RemotingException("CollectListItem failed: " & details, ex)
