@@ -243,16 +243,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' <summary>State of one list item collection: the request and the collector serving it.</summary>
             Private NotInheritable Class ItemCollectState
                 Friend ItemRequest As IListItemCollectRequest
-                Friend csk As ListItemCollector
+                Friend OwnerCollector As ListItemCollector
 
                 ''' <summary>Keeps the schema of this collection in the collector's cache for the next request on the list.</summary>
                 Friend Sub csl()
-                    Dim cache As ListItemCollectorCache = csk._collectorCache
+                    Dim cache As ListItemCollectorCache = OwnerCollector._collectorCache
                     cache.CachedUrl = ItemRequest.Url
                     cache.CachedListGuid = ItemRequest.ListGuid
-                    cache.CachedFieldTypes = csk._fieldTypes
-                    cache.CachedFolders = csk._lookupFields
-                    cache.CachedItems = csk.FieldBatches
+                    cache.CachedFieldTypes = OwnerCollector._fieldTypes
+                    cache.CachedFolders = OwnerCollector._lookupFields
+                    cache.CachedItems = OwnerCollector.FieldBatches
                 End Sub
             End Class
 

@@ -89,7 +89,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Dim schemaLookupFieldRef As String
                 Dim collectState As New ItemCollectState
                 collectState.ItemRequest = request
-                collectState.csk = Me
+                collectState.OwnerCollector = Me
                 Dim reuseParentSchema As Boolean
                 reuseParentSchema = False
                 Me._queryDocument = New XmlDocument
