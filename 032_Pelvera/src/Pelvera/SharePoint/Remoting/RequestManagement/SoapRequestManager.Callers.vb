@@ -246,7 +246,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Friend OwnerCollector As ListItemCollector
 
                 ''' <summary>Keeps the schema of this collection in the collector's cache for the next request on the list.</summary>
-                Friend Sub csl()
+                Friend Sub StoreInCache()
                     Dim cache As ListItemCollectorCache = OwnerCollector._collectorCache
                     cache.CachedUrl = ItemRequest.Url
                     cache.CachedListGuid = ItemRequest.ListGuid

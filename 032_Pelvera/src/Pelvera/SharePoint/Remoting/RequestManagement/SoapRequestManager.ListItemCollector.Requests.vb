@@ -365,8 +365,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 End If
 
                                 If Me._collectorCache IsNot Nothing AndAlso collectState.ItemRequest.CollectResultType = RequestResultType.RawXml Then
-                                    Dim collectActions As Action() = {AddressOf collectState.csl}
-                                    ' Parallel.Invoke returns only after csl finishes, so the
+                                    Dim collectActions As Action() = {AddressOf collectState.StoreInCache}
+                                    ' Parallel.Invoke returns only after StoreInCache finishes, so the
                                     ' first request waits for it.
                                     Parallel.Invoke(collectActions)
                                 End If
