@@ -7,7 +7,7 @@ Imports Microsoft.SharePoint.Client
 Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
-        Private zs As ListItemCollectorCache
+        Private _listSchemaCache As ListItemCollectorCache
         Private _currentCollector As ListItemCollector
 
 #Region "Request - View Collection"
@@ -200,10 +200,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 ' One n instance is created on first use and reused by every shared collection.
                 ' Only the per-call collector is disposed.
-                If Me.zs Is Nothing Then
-                    Me.zs = New ListItemCollectorCache(Me._manager)
+                If Me._listSchemaCache Is Nothing Then
+                    Me._listSchemaCache = New ListItemCollectorCache(Me._manager)
                 End If
-                collector = New ListItemCollector(Me._manager, request, True, Me.zs)
+                collector = New ListItemCollector(Me._manager, request, True, Me._listSchemaCache)
                 If Not Me._manager.CancelRequested Then
                     collector.Collect()
                 End If
