@@ -21,7 +21,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Private _currentCollector As ListItemCollector
 #End If
 
-        Private zw As ListItemCollector
+        Private _otherCollector As ListItemCollector
 
 #If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
         Private _suspendedCollectors As Dictionary(Of Guid, ListItemCollector)
@@ -82,8 +82,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     _currentCollector.CancelCollect()
                 End If
 
-                If (zw IsNot Nothing) Then
-                    zw.CancelCollect()
+                If (_otherCollector IsNot Nothing) Then
+                    _otherCollector.CancelCollect()
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CancelCollect", ex.Message)
