@@ -188,7 +188,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Public Sub New(ByVal title As String, ByVal url As String, ByVal location As String, ByVal storage As Long, ByVal total As Integer, ByVal traversed As Integer, ByVal pageCount As Integer)
             ghR9EZ = title
-            iye = url
+            PersonalSiteUrl = url
             Location = location
             StorageSize = storage
             iyf = total
@@ -197,7 +197,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Sub
 
         Public ReadOnly Property ghR9EZ As String
-        Public ReadOnly Property iye As String
+        Public ReadOnly Property PersonalSiteUrl As String
         Public ReadOnly Property Location As String
         Public ReadOnly Property StorageSize As Long
         Public ReadOnly Property iyf As Integer

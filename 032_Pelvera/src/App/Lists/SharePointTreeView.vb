@@ -1491,7 +1491,7 @@ Namespace App.Lists
                 _tree.CurrentPage = pagingResult.iyg
                 Try
                     _name = pagingResult.ghR9EZ
-                    _siteUrl = pagingResult.iye
+                    _siteUrl = pagingResult.PersonalSiteUrl
                     _displayTitle = _name
                     _location = pagingResult.Location
                     _storageSize = CStr(pagingResult.StorageSize)
