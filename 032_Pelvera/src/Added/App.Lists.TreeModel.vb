@@ -191,7 +191,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             PersonalSiteUrl = url
             Location = location
             StorageSize = storage
-            iyf = total
+            TotalSiteCount = total
             iyg = traversed
             iyh = pageCount
         End Sub
@@ -200,7 +200,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Public ReadOnly Property PersonalSiteUrl As String
         Public ReadOnly Property Location As String
         Public ReadOnly Property StorageSize As Long
-        Public ReadOnly Property iyf As Integer
+        Public ReadOnly Property TotalSiteCount As Integer
         Public ReadOnly Property iyg As Integer
         Public ReadOnly Property iyh As Integer
     End Class

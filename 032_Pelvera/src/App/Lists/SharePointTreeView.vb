@@ -1495,9 +1495,9 @@ Namespace App.Lists
                     _displayTitle = _name
                     _location = pagingResult.Location
                     _storageSize = CStr(pagingResult.StorageSize)
-                    ' Runs on the tree's thread through Invoke. A zero iyf keeps the total already
+                    ' Runs on the tree's thread through Invoke. A zero TotalSiteCount keeps the total already
                     ' known instead of overwriting it with 0.
-                    _tree.Invoke(New PagingUpdateDelegate(Sub() _tree.SetTotalUserCount(CInt(IIf(Not (pagingResult.iyf = 0), pagingResult.iyf, _tree.TotalUserCount)))))
+                    _tree.Invoke(New PagingUpdateDelegate(Sub() _tree.SetTotalUserCount(CInt(IIf(Not (pagingResult.TotalSiteCount = 0), pagingResult.TotalSiteCount, _tree.TotalUserCount)))))
                     _processed += 1
                     _tree.processStatusUpdater.CanCancel = True
                     ' Progress divides by iyh, so with iyh 25 the tenth site reports 40. A zero
