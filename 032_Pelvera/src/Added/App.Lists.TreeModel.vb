@@ -192,7 +192,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Location = location
             StorageSize = storage
             TotalSiteCount = total
-            iyg = traversed
+            PassedCount = traversed
             iyh = pageCount
         End Sub
 
@@ -201,7 +201,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Public ReadOnly Property Location As String
         Public ReadOnly Property StorageSize As Long
         Public ReadOnly Property TotalSiteCount As Integer
-        Public ReadOnly Property iyg As Integer
+        Public ReadOnly Property PassedCount As Integer
         Public ReadOnly Property iyh As Integer
     End Class
 

@@ -560,7 +560,7 @@ Namespace App.Lists
                 Dim skipCount As Integer
                 If node.ddh = SPTreeNodeType.DownArrow Then
                     ' The down arrow carries no Tag; the next page starts from CurrentPage, the
-                    ' last iyg value reported by PersonalSiteCollector.OnCollect.
+                    ' last PassedCount value reported by PersonalSiteCollector.OnCollect.
                     collector = New PersonalSiteCollector(Me, CType(node.Parent, FolderTreeNode), CurrentPage, PageSize)
                     ' An arrow sits among its parent's children, so clearing the parent removes
                     ' the previous page and both arrows before the collector adds the new page
@@ -1488,7 +1488,7 @@ Namespace App.Lists
 
             Public Sub OnCollect(ByVal result As CollectResult2) Implements IUserCollectionView.OnCollect
                 Dim pagingResult As PagingResult = CType(result, PagingResult)
-                _tree.CurrentPage = pagingResult.iyg
+                _tree.CurrentPage = pagingResult.PassedCount
                 Try
                     _name = pagingResult.ghR9EZ
                     _siteUrl = pagingResult.PersonalSiteUrl
