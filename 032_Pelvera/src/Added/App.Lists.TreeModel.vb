@@ -193,7 +193,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             StorageSize = storage
             TotalSiteCount = total
             PassedCount = traversed
-            iyh = pageCount
+            SitesPerPage = pageCount
         End Sub
 
         Public ReadOnly Property ghR9EZ As String
@@ -202,7 +202,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Public ReadOnly Property StorageSize As Long
         Public ReadOnly Property TotalSiteCount As Integer
         Public ReadOnly Property PassedCount As Integer
-        Public ReadOnly Property iyh As Integer
+        Public ReadOnly Property SitesPerPage As Integer
     End Class
 
     Partial Public Class AreaRequestResult

@@ -1500,9 +1500,9 @@ Namespace App.Lists
                     _tree.Invoke(New PagingUpdateDelegate(Sub() _tree.SetTotalUserCount(CInt(IIf(Not (pagingResult.TotalSiteCount = 0), pagingResult.TotalSiteCount, _tree.TotalUserCount)))))
                     _processed += 1
                     _tree.processStatusUpdater.CanCancel = True
-                    ' Progress divides by iyh, so with iyh 25 the tenth site reports 40. A zero
-                    ' iyh makes CInt overflow, and the Catch below shows that as a message box.
-                    _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmj() & _siteUrl & ResourceStrings.λ(), CInt(_processed / pagingResult.iyh * 100))
+                    ' Progress divides by SitesPerPage, so with SitesPerPage 25 the tenth site reports 40. A zero
+                    ' SitesPerPage makes CInt overflow, and the Catch below shows that as a message box.
+                    _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmj() & _siteUrl & ResourceStrings.λ(), CInt(_processed / pagingResult.SitesPerPage * 100))
                     _newNode = New FolderTreeNode(SPTreeNodeType.OneDrivePersonalSites, CStr(IIf(_tree.ShowTitles, _name, _displayTitle)), _siteUrl, CType(Nothing, List(Of String)))
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                     _newNode.SiteCollectionUrl = _siteUrl
