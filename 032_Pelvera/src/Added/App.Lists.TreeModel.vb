@@ -211,7 +211,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Return AreaName
             End Get
         End Property
-        Public ReadOnly Property iya As Guid
+        Public ReadOnly Property AreaId As Guid
             Get
                 Return AreaGuid
             End Get

@@ -22,13 +22,13 @@ Public Class SubArea
     End Sub
 
     ''' <summary>
-    ''' iya feeds AreaGuid, AreaTitle feeds AreaName and iyb feeds AreaUrl.
+    ''' AreaId feeds AreaGuid, AreaTitle feeds AreaName and iyb feeds AreaUrl.
     ''' </summary>
     Public Sub New(ByVal oCtx As SharePointConnection, ByVal oSite As SharePointWeb, ByVal info As AreaCollectResult)
 
         Me.oCtx = oCtx
         Me.oSite = oSite
-        Me.name = info.iya
+        Me.name = info.AreaId
         Me.displayName = info.AreaTitle
         Me.internalName = info.iyb
     End Sub

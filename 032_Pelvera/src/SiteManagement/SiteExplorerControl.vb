@@ -761,7 +761,7 @@ Public Class SiteExplorerControl
             Dim area As AreaCollectResult = CType(result, AreaCollectResult)
             Try
                 _count += 1
-                _areaNode = New ItemKey(SPTreeNodeType.Area, area.AreaTitle, area.iya, area.iyb, CType(Nothing, List(Of String)), "", "Entire Site")
+                _areaNode = New ItemKey(SPTreeNodeType.Area, area.AreaTitle, area.AreaId, area.iyb, CType(Nothing, List(Of String)), "", "Entire Site")
                 ' The placeholder child makes the area expandable. It is also what makes
                 ' AfterExpand's count equal 1, which triggers the first load.
                 _areaNode.Nodes.Add(New ItemKey(SPTreeNodeType.Search, "Loading...", CType(Nothing, List(Of String))))

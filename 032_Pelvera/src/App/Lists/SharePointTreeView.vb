@@ -1347,7 +1347,7 @@ Namespace App.Lists
                     _processed += 1
                     _tree.processStatusUpdater.CanCancel = True
                     _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmp() & areaResult.AreaTitle & ResourceStrings.λ(), CInt(_processed / _tree._progressTotal * 100))
-                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.AreaTitle, areaResult.iyb)), areaResult.iya, areaResult.iyb, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
+                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.AreaTitle, areaResult.iyb)), areaResult.AreaId, areaResult.iyb, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
                     ' Each new area gets a Search placeholder child, so it shows an expand glyph
                     ' and loads on first expand.
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
