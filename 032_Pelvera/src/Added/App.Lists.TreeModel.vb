@@ -216,7 +216,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Return AreaGuid
             End Get
         End Property
-        Public ReadOnly Property iyb As String
+        Public ReadOnly Property AreaAddress As String
             Get
                 Return AreaUrl
             End Get

@@ -22,7 +22,7 @@ Public Class SubArea
     End Sub
 
     ''' <summary>
-    ''' AreaId feeds AreaGuid, AreaTitle feeds AreaName and iyb feeds AreaUrl.
+    ''' AreaId feeds AreaGuid, AreaTitle feeds AreaName and AreaAddress feeds AreaUrl.
     ''' </summary>
     Public Sub New(ByVal oCtx As SharePointConnection, ByVal oSite As SharePointWeb, ByVal info As AreaCollectResult)
 
@@ -30,7 +30,7 @@ Public Class SubArea
         Me.oSite = oSite
         Me.name = info.AreaId
         Me.displayName = info.AreaTitle
-        Me.internalName = info.iyb
+        Me.internalName = info.AreaAddress
     End Sub
     Public ReadOnly Property Session() As SharePointConnection
         Get
@@ -108,7 +108,7 @@ Public Class SubAreaCollection
         Dim Info As AreaCollectResult = result
         ' Each child's site is looked up from the child's own address rather than copied from the
         ' owner.
-        Dim oSite As SharePointWeb = area.Session.LegacyCollector.ConnectWeb(Info.iyb, Nothing, False)
+        Dim oSite As SharePointWeb = area.Session.LegacyCollector.ConnectWeb(Info.AreaAddress, Nothing, False)
         AddArea(New SubArea(area.Session, oSite, Info))
 
     End Sub

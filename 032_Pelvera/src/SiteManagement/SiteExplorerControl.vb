@@ -761,11 +761,11 @@ Public Class SiteExplorerControl
             Dim area As AreaCollectResult = CType(result, AreaCollectResult)
             Try
                 _count += 1
-                _areaNode = New ItemKey(SPTreeNodeType.Area, area.AreaTitle, area.AreaId, area.iyb, CType(Nothing, List(Of String)), "", "Entire Site")
+                _areaNode = New ItemKey(SPTreeNodeType.Area, area.AreaTitle, area.AreaId, area.AreaAddress, CType(Nothing, List(Of String)), "", "Entire Site")
                 ' The placeholder child makes the area expandable. It is also what makes
                 ' AfterExpand's count equal 1, which triggers the first load.
                 _areaNode.Nodes.Add(New ItemKey(SPTreeNodeType.Search, "Loading...", CType(Nothing, List(Of String))))
-                _areaNode.ToolTipText = "Url: " & area.iyb & vbCrLf & "Title: " & area.AreaTitle & vbCrLf & "Name: " & area.iyb
+                _areaNode.ToolTipText = "Url: " & area.AreaAddress & vbCrLf & "Title: " & area.AreaTitle & vbCrLf & "Name: " & area.AreaAddress
 
                 If Not _cancellationToken.IsCancellationRequested AndAlso _treeView.IsHandleCreated Then
                     ' Invoke runs the add on the UI thread and waits for it. Results that arrive

@@ -1347,11 +1347,11 @@ Namespace App.Lists
                     _processed += 1
                     _tree.processStatusUpdater.CanCancel = True
                     _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fmp() & areaResult.AreaTitle & ResourceStrings.λ(), CInt(_processed / _tree._progressTotal * 100))
-                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.AreaTitle, areaResult.iyb)), areaResult.AreaId, areaResult.iyb, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
+                    _newNode = New FolderTreeNode(SPTreeNodeType.Area, CStr(IIf(_tree.ShowTitles, areaResult.AreaTitle, areaResult.AreaAddress)), areaResult.AreaId, areaResult.AreaAddress, CType(Nothing, List(Of String)), "", ResourceStrings.Ψ())
                     ' Each new area gets a Search placeholder child, so it shows an expand glyph
                     ' and loads on first expand.
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
-                    _newNode.ToolTipText = ResourceStrings.fhb() & areaResult.iyb & ResourceStrings.fmk() & areaResult.AreaTitle & ResourceStrings.fml() & areaResult.iyb
+                    _newNode.ToolTipText = ResourceStrings.fhb() & areaResult.AreaAddress & ResourceStrings.fmk() & areaResult.AreaTitle & ResourceStrings.fml() & areaResult.AreaAddress
                     ' Nodes are added through Invoke so the tree changes on its own thread.
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
