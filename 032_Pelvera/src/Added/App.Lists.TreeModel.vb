@@ -229,7 +229,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Return Title
             End Get
         End Property
-        Public ReadOnly Property iyc As String
+        Public ReadOnly Property WebAddress As String
             Get
                 Return Url
             End Get

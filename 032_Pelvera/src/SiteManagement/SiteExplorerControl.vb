@@ -827,7 +827,7 @@ Public Class SiteExplorerControl
             Dim web As WebCollectResult = CType(result, WebCollectResult)
             Try
                 _webName = web.ghR9EZ
-                _webUrl = web.iyc
+                _webUrl = web.WebAddress
                 _webTitle = _webName
                 _count += 1
                 _webNode = New ItemKey(SPTreeNodeType.Web, _webName, _webUrl, CType(Nothing, List(Of String)))

@@ -1398,7 +1398,7 @@ Namespace App.Lists
                 Dim webResult As WebCollectResult = CType(result, WebCollectResult)
                 Try
                     _webTitle = webResult.ghR9EZ
-                    _webUrl = webResult.iyc
+                    _webUrl = webResult.WebAddress
                     ' _displayTitle copies _webTitle, so the node text is the same whichever way
                     ' ShowTitles is set.
                     _displayTitle = _webTitle
