@@ -64,11 +64,11 @@ Namespace App.Lists
             End Set
         End Property
 
-        Public Sub QX183(ByVal nodeType As SPTreeNodeType)
+        Public Sub SetNodeImage(ByVal nodeType As SPTreeNodeType)
             SetImageInfo(nodeType)
         End Sub
 
-        Public Sub QX183(ByVal templateId As Integer, ByVal configuration As Integer)
+        Public Sub SetNodeImage(ByVal templateId As Integer, ByVal configuration As Integer)
             SetImageInfo(templateId, configuration)
         End Sub
 
@@ -90,7 +90,7 @@ Namespace App.Lists
                 roots.Add(New FolderTreeNode(SPTreeNodeType.OneDriveAdminWeb, AdminCenterUrl, AdminCenterUrl, CType(Nothing, List(Of String))))
             End If
             For Each root As FolderTreeNode In roots
-                root.QX183(root.ddh)
+                root.SetNodeImage(root.ddh)
                 root.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, SharePointDefinition.ResourceStrings.fli(), CType(Nothing, List(Of String))))
                 Invoke(New AddChildDelegate(AddressOf Nodes.Add), root)
             Next
@@ -107,7 +107,7 @@ Namespace App.Lists
                 _title = list.Attributes("Title").Value
                 _listGuid = New Guid(list.Attributes("ID").Value)
                 _currentNode = New FolderTreeNode(SPTreeNodeType.Library, _title, _listGuid, _parentNode.ddi, Nothing, If(rootFolder Is Nothing, "/", rootFolder.Value), "/")
-                _currentNode.QX183(CInt(list.Attributes("ServerTemplate").Value), -1)
+                _currentNode.SetNodeImage(CInt(list.Attributes("ServerTemplate").Value), -1)
                 If _tree.MaxLoadLevel > SPTreeNodeType.Library Then
                     _currentNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, SharePointDefinition.ResourceStrings.fli(), CType(Nothing, List(Of String))))
                 End If

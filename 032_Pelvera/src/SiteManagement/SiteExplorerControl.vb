@@ -837,7 +837,7 @@ Public Class SiteExplorerControl
                 ' AfterExpand.
                 _webNode.Nodes.Add(New ItemKey(SPTreeNodeType.Search, "Loading...", CType(Nothing, List(Of String))))
                 _webNode.ToolTipText = "Url: " & _webUrl & vbCrLf & "Title: " & _webName & vbCrLf & "Name: " & _webTitle
-                _webNode.QX183(SPTreeNodeType.Web)
+                _webNode.SetNodeImage(SPTreeNodeType.Web)
 
                 If Not _cancellationToken.IsCancellationRequested AndAlso _treeView.IsHandleCreated Then
                     _treeView.Invoke(New TreeNodeAddDelegate(AddressOf _parentNode.Nodes.Add), New Object() {_webNode})
@@ -1153,7 +1153,7 @@ Public Class SiteExplorerControl
             ' 1 lined up with a distinct page.
             If position IsNot Nothing AndAlso Not _owner.PositionHistory.Contains(position) Then
                 Dim nextPageNode As ItemKey = New ItemKey(SPTreeNodeType.DownArrow)
-                nextPageNode.QX183(SPTreeNodeType.DownArrow)
+                nextPageNode.SetNodeImage(SPTreeNodeType.DownArrow)
                 If _treeView.IsHandleCreated Then
                     _treeView.Invoke(New PagingUpdateDelegate(Sub() _libraryNode.Expand()))
                 Else

@@ -1409,7 +1409,7 @@ Namespace App.Lists
                     _newNode.jtq = webResult.iyd
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                     _newNode.ToolTipText = ResourceStrings.fhb() & _webUrl & ResourceStrings.fmk() & _webTitle & ResourceStrings.fml() & _displayTitle
-                    _newNode.QX183(SPTreeNodeType.Web)
+                    _newNode.SetNodeImage(SPTreeNodeType.Web)
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
                         _tree.DetailView.AddItem(_newNode)
@@ -1471,7 +1471,7 @@ Namespace App.Lists
             Public Sub EnableArrow(ByVal top As Boolean, ByVal bottom As Boolean, Optional ByVal skipCount As Integer = 0) Implements IUserCollectionView.EnableArrow
                 If top Then
                     _newNode = New FolderTreeNode(SPTreeNodeType.UpArrow)
-                    _newNode.QX183(SPTreeNodeType.UpArrow)
+                    _newNode.SetNodeImage(SPTreeNodeType.UpArrow)
                     _newNode.ToolTipText = ResourceStrings.fmn()
                     ' The up arrow remembers where the previous page starts; CollectPersonalSites
                     ' reads this Tag back as the skip count.
@@ -1480,7 +1480,7 @@ Namespace App.Lists
                 End If
                 If bottom Then
                     _newNode = New FolderTreeNode(SPTreeNodeType.DownArrow)
-                    _newNode.QX183(SPTreeNodeType.DownArrow)
+                    _newNode.SetNodeImage(SPTreeNodeType.DownArrow)
                     _newNode.ToolTipText = ResourceStrings.fmo()
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                 End If
@@ -1507,7 +1507,7 @@ Namespace App.Lists
                     _newNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                     _newNode.SiteCollectionUrl = _siteUrl
                     _newNode.ToolTipText = ResourceStrings.fhb() & _siteUrl & ResourceStrings.fmk() & _name & ResourceStrings.fml() & _displayTitle & ResourceStrings.fmm() & _location
-                    _newNode.QX183(SPTreeNodeType.OneDrivePersonalSites)
+                    _newNode.SetNodeImage(SPTreeNodeType.OneDrivePersonalSites)
                     _newNode.StorageSize = _storageSize
                     _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _newNode)
                     If _tree.IsDetailViewLinked Then
@@ -1807,18 +1807,18 @@ Namespace App.Lists
                     If rowCount > 0 Then
                         If fileResult.Value.StartsWith(ResourceStrings.flh()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.Site, fileResult.Title, CType(Nothing, List(Of String)))
-                            resultNode.QX183(SPTreeNodeType.Site)
+                            resultNode.SetNodeImage(SPTreeNodeType.Site)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.flj()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.Web, fileResult.Title, CType(Nothing, List(Of String)))
-                            resultNode.QX183(SPTreeNodeType.Web)
+                            resultNode.SetNodeImage(SPTreeNodeType.Web)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.flk()) And Not fileResult.Value.StartsWith(ResourceStrings.fll()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.Library, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
                             resultNode.IconIndex = CStr(iconIndex)
                             resultNode.jts = CStr(baseType)
-                            resultNode.QX183(iconIndex, -1)
+                            resultNode.SetNodeImage(iconIndex, -1)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.fll()) Or fileResult.Value.StartsWith(ResourceStrings.flm()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.File, fileResult.Title, CType(Nothing, List(Of String)))
@@ -1828,7 +1828,7 @@ Namespace App.Lists
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
                                 resultNode.jtr = fileResult.Tag
                             End If
-                            resultNode.QX183(SPTreeNodeType.File)
+                            resultNode.SetNodeImage(SPTreeNodeType.File)
                         Else
                             resultNode = New FolderTreeNode(SPTreeNodeType.ExternalFile, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
@@ -1837,7 +1837,7 @@ Namespace App.Lists
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
                                 resultNode.jtr = fileResult.Tag
                             End If
-                            resultNode.QX183(SPTreeNodeType.ExternalFile)
+                            resultNode.SetNodeImage(SPTreeNodeType.ExternalFile)
                         End If
 
                         If resultNode IsNot Nothing Then
