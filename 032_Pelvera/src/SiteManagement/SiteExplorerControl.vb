@@ -106,7 +106,7 @@ Public Class SiteExplorerControl
         Dim sptRoot As New ItemKey(tNode.ddh, tNode.Text, tNode.jtp, tNode.t8m7L)
         sptRoot.jtr = tNode.jtr
         sptRoot.IconIndex = tNode.IconIndex
-        sptRoot.jts = tNode.jts
+        sptRoot.BaseTypeText = tNode.BaseTypeText
         sptRoot.jtt = tNode.jtt
         sptRoot.ListCount = tNode.ListCount
         sptRoot.jtu = tNode.jtu
@@ -116,7 +116,7 @@ Public Class SiteExplorerControl
             Dim newNode As New ItemKey(node.ddh, node.Text, node.jtp, node.t8m7L)
             newNode.jtr = node.jtr
             newNode.IconIndex = node.IconIndex
-            newNode.jts = node.jts
+            newNode.BaseTypeText = node.BaseTypeText
             newNode.jtt = node.jtt
             newNode.ListCount = node.ListCount
             newNode.jtu = node.jtu

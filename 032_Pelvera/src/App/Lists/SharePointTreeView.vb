@@ -1817,14 +1817,14 @@ Namespace App.Lists
                             resultNode = New FolderTreeNode(SPTreeNodeType.Library, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
                             resultNode.IconIndex = CStr(iconIndex)
-                            resultNode.jts = CStr(baseType)
+                            resultNode.BaseTypeText = CStr(baseType)
                             resultNode.SetNodeImage(iconIndex, -1)
                             _searchResultNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                         ElseIf fileResult.Value.StartsWith(ResourceStrings.fll()) Or fileResult.Value.StartsWith(ResourceStrings.flm()) Then
                             resultNode = New FolderTreeNode(SPTreeNodeType.File, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
                             resultNode.IconIndex = CStr(iconIndex)
-                            resultNode.jts = CStr(baseType)
+                            resultNode.BaseTypeText = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
                                 resultNode.jtr = fileResult.Tag
                             End If
@@ -1833,7 +1833,7 @@ Namespace App.Lists
                             resultNode = New FolderTreeNode(SPTreeNodeType.ExternalFile, fileResult.Title, CType(Nothing, List(Of String)))
                             GetIconIndex(fileResult.Value, iconIndex, baseType)
                             resultNode.IconIndex = CStr(iconIndex)
-                            resultNode.jts = CStr(baseType)
+                            resultNode.BaseTypeText = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
                                 resultNode.jtr = fileResult.Tag
                             End If
