@@ -13,7 +13,7 @@ Namespace App.Lists
     Public Class FolderTreeNode
         Inherits SPTreeNode
 
-        Public SiteCollectionUrl, jtp, jtq, jtr, BaseTypeText, IconIndex, StorageSize As String
+        Public SiteCollectionUrl, jtp, jtq, FileTag, BaseTypeText, IconIndex, StorageSize As String
         Public Enabled As Boolean = True
         Private ReadOnly _values As List(Of String)
 

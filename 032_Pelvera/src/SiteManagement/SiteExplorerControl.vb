@@ -104,7 +104,7 @@ Public Class SiteExplorerControl
 
         ' add root
         Dim sptRoot As New ItemKey(tNode.ddh, tNode.Text, tNode.jtp, tNode.t8m7L)
-        sptRoot.jtr = tNode.jtr
+        sptRoot.FileTag = tNode.FileTag
         sptRoot.IconIndex = tNode.IconIndex
         sptRoot.BaseTypeText = tNode.BaseTypeText
         sptRoot.jtt = tNode.jtt
@@ -114,7 +114,7 @@ Public Class SiteExplorerControl
 
         For Each node As ItemKey In tNode.Nodes
             Dim newNode As New ItemKey(node.ddh, node.Text, node.jtp, node.t8m7L)
-            newNode.jtr = node.jtr
+            newNode.FileTag = node.FileTag
             newNode.IconIndex = node.IconIndex
             newNode.BaseTypeText = node.BaseTypeText
             newNode.jtt = node.jtt

@@ -1826,7 +1826,7 @@ Namespace App.Lists
                             resultNode.IconIndex = CStr(iconIndex)
                             resultNode.BaseTypeText = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
-                                resultNode.jtr = fileResult.Tag
+                                resultNode.FileTag = fileResult.Tag
                             End If
                             resultNode.SetNodeImage(SPTreeNodeType.File)
                         Else
@@ -1835,7 +1835,7 @@ Namespace App.Lists
                             resultNode.IconIndex = CStr(iconIndex)
                             resultNode.BaseTypeText = CStr(baseType)
                             If fileResult.Tag IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileResult.Tag) Then
-                                resultNode.jtr = fileResult.Tag
+                                resultNode.FileTag = fileResult.Tag
                             End If
                             resultNode.SetNodeImage(SPTreeNodeType.ExternalFile)
                         End If
