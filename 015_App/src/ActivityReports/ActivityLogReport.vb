@@ -259,10 +259,10 @@ Namespace ActivityReports
                     ' Without physical export the catalog grid has neither the cwm nor the cwn
                     ' column, so no visibility switch is needed.
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        avr(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                        avr(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
 
                         ' Both the cwm and cwn columns exist and share the header crl, and only
                         ' one is shown. Index 0 shows cwn and any other index shows cwm. The
@@ -275,13 +275,13 @@ Namespace ActivityReports
                             grid.Columns.Item(ReportStrings.cwn()).Visible = False
                         End If
                     Else
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
                     End If
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
                     ' The catalog page has no resolution tips, so both the browser and its toggle
                     ' are hidden.
                     catalogTipBrowser.Visible = False
@@ -360,18 +360,18 @@ Namespace ActivityReports
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
                         avs(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
                     Else
-                        avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                        avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
                     End If
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
 
                     activityTipBrowser.Visible = activityTipButton.Checked
                     activityTipBrowser.DocumentText = Nothing
@@ -389,14 +389,14 @@ Namespace ActivityReports
                     grid.Rows.Clear()
                     grid.Columns.Clear()
 
-                    avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                    avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                    avr(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
 
                     AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
@@ -423,19 +423,19 @@ Namespace ActivityReports
                     AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
-                    avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                    avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
 
                     ' The Λ column exists only when physical files were exported, so column
                     ' positions after it shift by one between the two layouts.
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                        avr(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
+                        AddPlainColumn(grid, ReportStrings.Λ(), ReportStrings.crl(), GetType(String))
                     End If
 
-                    avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-                    avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-                    avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-                    avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+                    AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+                    AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+                    AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
 
                     ' The export page hides its status strip and resolution tips entirely.
                     exportStatusStrip.Visible = False
@@ -463,8 +463,8 @@ Namespace ActivityReports
             grid.Columns.Clear()
             If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
                 avs(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
-                avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
                 avs(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
 
                 activityFilterCombo.Visible = True
@@ -485,15 +485,15 @@ Namespace ActivityReports
                 ' group label are hidden.
                 activityFilterCombo.Visible = False
                 activityGroupByLabel.Visible = False
-                avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
-                avr(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
+                AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
             End If
 
-            avr(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
-            avr(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
-            avr(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
-            avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
-            avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
+            AddPlainColumn(grid, ReportStrings.Κ(), ReportStrings.crm(), GetType(Double))
+            AddPlainColumn(grid, ReportStrings.cxa(), ReportStrings.crn(), GetType(Double))
+            AddPlainColumn(grid, ReportStrings.Μ(), ReportStrings.Μ(), GetType(String))
+            AddPlainColumn(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
+            AddPlainColumn(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
             'Showing resolution
             activityTipBrowser.Visible = activityTipButton.Checked
             activityTipBrowser.DocumentText = Nothing

@@ -44,7 +44,7 @@ Namespace ActivityReports
             End Get
         End Property
 
-        Private Sub avr(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
+        Private Sub AddPlainColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
             AddGridColumn(dataGrid, columnName, columnHeader, type)
         End Sub
 
