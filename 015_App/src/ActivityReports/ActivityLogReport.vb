@@ -362,7 +362,7 @@ Namespace ActivityReports
                     If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
                         AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
                         AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                        avs(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
+                        AddLinkGridColumn(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
                     Else
                         AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
                         AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
@@ -462,10 +462,10 @@ Namespace ActivityReports
             grid.Rows.Clear()
             grid.Columns.Clear()
             If taskSettings IsNot Nothing AndAlso taskSettings.FileOptions.ExportPhysicalFile = True Then
-                avs(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
+                AddLinkGridColumn(grid, ReportStrings.cwm(), ReportStrings.crl(), GetType(String))
                 AddPlainColumn(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
                 AddPlainColumn(grid, ReportStrings.Ι(), ReportStrings.crk(), GetType(String))
-                avs(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
+                AddLinkGridColumn(grid, ReportStrings.cwn(), ReportStrings.crl(), GetType(String))
 
                 activityFilterCombo.Visible = True
                 activityGroupByLabel.Visible = True

@@ -48,7 +48,7 @@ Namespace ActivityReports
             AddGridColumn(dataGrid, columnName, columnHeader, type)
         End Sub
 
-        Private Sub avs(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
+        Private Sub AddLinkGridColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
             AddLinkColumn(dataGrid, columnName, columnHeader, type)
         End Sub
 
