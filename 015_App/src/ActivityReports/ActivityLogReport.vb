@@ -339,9 +339,9 @@ Namespace ActivityReports
 
                     ' These three columns are added after all the standard columns, so they always
                     ' come last.
-                    xjJyE(treeGrid, ReportStrings.Ώ(), ReportStrings.Ώ(), GetType(String), False)
-                    xjJyE(treeGrid, ReportStrings.dey(), ReportStrings.dey(), GetType(String), False)
-                    xjJyE(treeGrid, ReportStrings.dez(), ReportStrings.dez(), GetType(String), False)
+                    AddTreeGridColumn(treeGrid, ReportStrings.Ώ(), ReportStrings.Ώ(), GetType(String), False)
+                    AddTreeGridColumn(treeGrid, ReportStrings.dey(), ReportStrings.dey(), GetType(String), False)
+                    AddTreeGridColumn(treeGrid, ReportStrings.dez(), ReportStrings.dez(), GetType(String), False)
 
                     'Showing resolution
                     activityTipBrowser.Visible = activityTipButton.Checked

@@ -52,7 +52,7 @@ Namespace ActivityReports
             AddLinkColumn(dataGrid, columnName, columnHeader, type)
         End Sub
 
-        Private Sub xjJyE(ByVal dataView As ExportControls.ContentTree, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type, Optional ByVal visibility As Boolean = True)
+        Private Sub AddTreeGridColumn(ByVal dataView As ExportControls.ContentTree, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type, Optional ByVal visibility As Boolean = True)
             AddTreeColumn(dataView, columnName, columnHeader, type, visibility)
         End Sub
 
