@@ -8,29 +8,29 @@ Imports Pelvera.SPListX.Exporting.Model
 Namespace ExportTaskForms
     ''' <summary>
     ''' Settings form whose pages are keyed by StringTable names. ViewOrder holds the page sequence
-    ''' and Pages caches the views already built. Every view gets the same bjq instance, so all
+    ''' and Pages caches the views already built. Every view gets the same currentSettings instance, so all
     ''' pages edit one shared settings object.
     ''' </summary>
     Public Class ExportTaskForm
         Inherits WizardViews.FormViewBase
         Implements IExportTaskContext
 
-        Private bjq As Pelvera.SPListX.Exporting.Model.TaskSettings
+        Private currentSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
         Private credentials As Net.ICredentials
 
         Public Sub New(ByVal c As Panel, ByVal e As Pelvera.SPListX.Exporting.Model.TaskSettings)
             MyBase.New(c)
             MyBase.SetAllowNavigation(True)
-            bjq = e
+            currentSettings = e
         End Sub
 
         Public Property TaskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings Implements IExportTaskContext.TaskSettings
             Get
-                Return bjq
+                Return currentSettings
             End Get
             Set(value As Pelvera.SPListX.Exporting.Model.TaskSettings)
-                bjq = value
+                currentSettings = value
             End Set
         End Property
 
@@ -81,31 +81,31 @@ Namespace ExportTaskForms
             Dim form As WizardViews.FormView = Nothing
             Select Case viewName
                 Case StringTable.DecodeAt126562Len28()
-                    form = New ExportFormView1(viewName, bjq)
+                    form = New ExportFormView1(viewName, currentSettings)
                 Case StringTable.EncodedText17()
-                    form = New ListSelectionView(viewName, bjq)
+                    form = New ListSelectionView(viewName, currentSettings)
                 Case StringTable.EncodedText14()
-                    form = New FilterView(viewName, bjq)
+                    form = New FilterView(viewName, currentSettings)
                 Case StringTable.EncodedText15()
-                    form = New MappingView(viewName, bjq)
+                    form = New MappingView(viewName, currentSettings)
                 Case StringTable.EncodedText18()
-                    form = New ExportFormView3(viewName, bjq)
+                    form = New ExportFormView3(viewName, currentSettings)
                 Case StringTable.EncodedText09()
-                    form = New DestinationView(viewName, bjq)
+                    form = New DestinationView(viewName, currentSettings)
                 Case StringTable.EncodedText10()
-                    form = New ExportFormView6(viewName, bjq)
+                    form = New ExportFormView6(viewName, currentSettings)
                 Case StringTable.EncodedText13()
-                    form = New CompressionOptionsPage(viewName, bjq)
+                    form = New CompressionOptionsPage(viewName, currentSettings)
                 Case StringTable.DecodeAt77890Len30()
-                    form = New MetadataView(viewName, bjq)
+                    form = New MetadataView(viewName, currentSettings)
                 Case StringTable.EncodedText12()
-                    form = New ExportFormView8(viewName, bjq)
+                    form = New ExportFormView8(viewName, currentSettings)
                 Case StringTable.DecodeString140()
-                    form = New ArchiveView(viewName, bjq)
+                    form = New ArchiveView(viewName, currentSettings)
                 Case StringTable.EncodedText11()
-                    form = New CompressionView(viewName, bjq)
+                    form = New CompressionView(viewName, currentSettings)
                 Case StringTable.GetTableText018()
-                    form = New ExportFormView11(viewName, bjq)
+                    form = New ExportFormView11(viewName, currentSettings)
             End Select
             Return form
 
@@ -182,7 +182,7 @@ Namespace ExportTaskForms
 
             ' Metadata on: the MetadataView page goes before DestinationView. The ArchiveView page
             ' goes before the last page. The EncodedText10 page goes before CompressionView.
-            If bjq.Metadata.CreateMetadataFile Then
+            If currentSettings.Metadata.CreateMetadataFile Then
                 If Not ViewOrder.Contains(StringTable.DecodeAt77890Len30()) Then
                     Dim destinationNode As LinkedListNode(Of String) = ViewOrder.Find(StringTable.EncodedText09())
                     If Not destinationNode Is Nothing Then
@@ -232,7 +232,7 @@ Namespace ExportTaskForms
             ' This block runs after the metadata block. So when ArchiveView is on, EncodedText12
             ' lands before it. When ArchiveView is off, EncodedText12 falls back to the spot
             ' before the last page. Either way it ends up where Initialize placed it.
-            If bjq.FileOptions.ExportPhysicalFile Then
+            If currentSettings.FileOptions.ExportPhysicalFile Then
                 If Not ViewOrder.Contains(StringTable.EncodedText12()) Then
                     Dim archiveNode As LinkedListNode(Of String) = ViewOrder.Find(StringTable.DecodeString140())
                     If archiveNode Is Nothing Then
