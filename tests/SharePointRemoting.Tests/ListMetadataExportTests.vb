@@ -26,7 +26,7 @@ Public Class ListMetadataExportTests
         Dim rows As New List(Of KeyValuePair(Of String, Dictionary(Of SPField, String)))()
 
         Dim organizer As New App.Export.ListMetadataOrganizer(Nothing)
-        organizer.Settings = New App.Export.az With {
+        organizer.Settings = New App.Export.ExportRunSettings With {
             .Credentials = New NetworkCredential(CsomSite.Login, CsomSite.Password, CsomSite.Domain),
             .ExportFieldCollection = New Dictionary(Of String, String) From {{"FileLeafRef", "Name"}},
             .FieldObjCollection = library.Fields,

@@ -1,5 +1,5 @@
 ' What App\Export\ListMetadataOrganizer.vb, App\Export\ExportRequest.vb and App\Caching\UrlValidator.vb use and no file
-' holds, written from those files: the organizer's export settings (az) and their three option enums, its
+' holds, written from those files: the organizer's export settings (ExportRunSettings) and their three option enums, its
 ' Invoke delegate (dc), and the hidden string tables' missing members (placeholders returning their own names).
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting
@@ -36,7 +36,7 @@ End Namespace
 Namespace App.Export
 
     ''' <summary>The settings of one metadata export run by ListMetadataOrganizer.</summary>
-    Friend Class az
+    Friend Class ExportRunSettings
         Public Credentials As NetworkCredential
         ''' <summary>The columns to export, keyed by name (display names, until the organizer swaps in InternalExportFieldCollection).</summary>
         Public ExportFieldCollection As New Dictionary(Of String, String)

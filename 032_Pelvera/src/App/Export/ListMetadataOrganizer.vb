@@ -46,7 +46,7 @@ Friend Class ListMetadataOrganizer
     Private ownerForm As Form = Nothing
     Private canMrgProgHndlr As Boolean = True
     Private processIndexMaxVar As Double
-    Private configSett As az
+    Private configSett As ExportRunSettings
     Private strMsg As String = String.Empty
     Private sourceFields As SPFieldCollection = Nothing
     Private SPFamily As SPVersionFamily = SPVersionFamily.SharePoint2007
@@ -59,11 +59,11 @@ Friend Class ListMetadataOrganizer
     Public Sub New(ByVal parentWindow As Form)
         ownerForm = parentWindow
     End Sub
-    Public Property Settings() As az
+    Public Property Settings() As ExportRunSettings
         Get
             Return configSett
         End Get
-        Set(ByVal value As az)
+        Set(ByVal value As ExportRunSettings)
             configSett = value
             ' Settings must not be Nothing here, because Credentials is read straight away.
             credential = configSett.Credentials
