@@ -1,6 +1,6 @@
 ' What App\Export\ListMetadataOrganizer.vb, App\Export\ExportRequest.vb and App\Caching\UrlValidator.vb use and no file
 ' holds, written from those files: the organizer's export settings (ExportRunSettings) and their three option enums, its
-' Invoke delegate (dc), and the hidden string tables' missing members (placeholders returning their own names).
+' Invoke delegate (UiCall), and the hidden string tables' missing members (placeholders returning their own names).
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.UI.Utilities
@@ -51,7 +51,7 @@ Namespace App.Export
     End Class
 
     ''' <summary>A call run through Control.Invoke on the form's thread, returning its result.</summary>
-    Friend Delegate Function dc(Of T)() As T
+    Friend Delegate Function UiCall(Of T)() As T
 
     ''' <summary>Hidden string table: its byte block is in no file, so each member returns its own name.</summary>
     Friend NotInheritable Class ba

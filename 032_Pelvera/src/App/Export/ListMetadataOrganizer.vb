@@ -170,7 +170,7 @@ Friend Class ListMetadataOrganizer
                 If ownerForm IsNot Nothing Then
                     ' Invoke shows the box on the thread that owns the form, because this method
                     ' may run off the UI thread.
-                    ownerForm.Invoke(New dc(Of DialogResult)(Function() MessageBox.Show("Unable to load SharePoint columns. Please enter valid SharePoint list or folder URL.", ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)))
+                    ownerForm.Invoke(New UiCall(Of DialogResult)(Function() MessageBox.Show("Unable to load SharePoint columns. Please enter valid SharePoint list or folder URL.", ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)))
 
                     If sourceFields IsNot Nothing Then
                         sourceFields = Nothing
@@ -209,7 +209,7 @@ Friend Class ListMetadataOrganizer
             Dim myWebEx As WebException = webEx
             strMsg = myWebEx.Message
             If ownerForm IsNot Nothing Then
-                ownerForm.Invoke(New dc(Of DialogResult)(Function() MessageBox.Show(myWebEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
+                ownerForm.Invoke(New UiCall(Of DialogResult)(Function() MessageBox.Show(myWebEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
             Else
                 MessageBox.Show(myWebEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
@@ -224,7 +224,7 @@ Friend Class ListMetadataOrganizer
             Dim myEx As Exception = ex
             strMsg = myEx.Message
             If ownerForm IsNot Nothing Then
-                ownerForm.Invoke(New dc(Of DialogResult)(Function() MessageBox.Show(myEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
+                ownerForm.Invoke(New UiCall(Of DialogResult)(Function() MessageBox.Show(myEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
             Else
                 MessageBox.Show(myEx.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
