@@ -80,7 +80,7 @@ End Namespace
 Namespace App.Caching
 
     ''' <summary>The source a ParsedEntry was read from; the files give it no members.</summary>
-    Public Class di
+    Public Class EntrySource
     End Class
 
 End Namespace

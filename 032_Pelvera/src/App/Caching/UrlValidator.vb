@@ -60,10 +60,10 @@ Namespace App.Caching
     ''' </summary>
     Public Class ParsedEntry
         Private m_name As String
-        Private m_source As di
+        Private m_source As EntrySource
         Private m_element As Xml.XmlElement
 
-        Public Sub New(name As String, source As di, element As Xml.XmlElement)
+        Public Sub New(name As String, source As EntrySource, element As Xml.XmlElement)
             m_name = name
             m_source = source
             m_element = element
@@ -75,7 +75,7 @@ Namespace App.Caching
             End Get
         End Property
 
-        Public ReadOnly Property Source As di
+        Public ReadOnly Property Source As EntrySource
             Get
                 Return m_source
             End Get
