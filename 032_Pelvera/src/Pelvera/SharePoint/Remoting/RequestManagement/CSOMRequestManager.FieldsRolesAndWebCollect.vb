@@ -20,7 +20,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' The role-definition and web-collection methods create their contexts through this field.
         ''' The other methods use spWeb.RequestManager.
         ''' </summary>
-        Private ek As HttpRequestManager
+        Private _contextManager As HttpRequestManager
 
 #Region "UpdateDisplayColumn"
 
@@ -332,7 +332,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Friend Function AddRoleDefinition(spWeb As SPWeb, spRoleDefinition As SPRoleDefinition, ByRef errorMessage As String) As Object
             Try
-                Using context As ClientContext = ek.CreateClientContext(spWeb.Url)
+                Using context As ClientContext = _contextManager.CreateClientContext(spWeb.Url)
 
                     Dim creationInfo As New RoleDefinitionCreationInformation()
 
@@ -361,7 +361,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 #Region "Update RoleDefinitions"
         Friend Function UpdateRoleDefinition(spWeb As SPWeb, spRoleDefinition As SPRoleDefinition, ByRef errorMessage As String) As Object
             Try
-                Using context As ClientContext = ek.CreateClientContext(spWeb.Url)
+                Using context As ClientContext = _contextManager.CreateClientContext(spWeb.Url)
                     context.Load(context.Web.RoleDefinitions)
                     context.ExecuteQuery()
                     ' The name identifies the permission level and is not changed. A name that
@@ -383,7 +383,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 #End Region
 
         Friend Sub CollectWebs(request As IWebCollectRequest)
-            Using context As ClientContext = ek.CreateClientContext(request.Url)
+            Using context As ClientContext = _contextManager.CreateClientContext(request.Url)
                 Try
 
                     Dim currentWeb As Web = context.Web
@@ -418,7 +418,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Friend Sub CollectSubWebs(request As IWebCollectRequest)
 
-            Using context As ClientContext = ek.CreateClientContext(request.Url)
+            Using context As ClientContext = _contextManager.CreateClientContext(request.Url)
                 Dim currentWeb As Web = context.Web
                 ' This returns only the subwebs the current user can access.
                 Dim subWebs As WebCollection = currentWeb.GetSubwebsForCurrentUser(New SubwebQuery())
@@ -429,9 +429,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' A 403 is retried once, only for the federated provider and only after the
                     ' context is refreshed. Other web errors are rethrown.
                     Dim errorResponse As HttpWebResponse = TryCast(webEx.Response, HttpWebResponse)
-                    If errorResponse IsNot Nothing AndAlso errorResponse.StatusCode = HttpStatusCode.Forbidden AndAlso ek.Provider = StsProvider.Federated Then
+                    If errorResponse IsNot Nothing AndAlso errorResponse.StatusCode = HttpStatusCode.Forbidden AndAlso _contextManager.Provider = StsProvider.Federated Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectSubWeb", "Retry", System.DateTime.Now)
-                        ek.RefreshContext()
+                        _contextManager.RefreshContext()
                         context.Load(subWebs)
                         context.ExecuteQuery()
                     Else

@@ -25,7 +25,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             m_HttpRequestManager = httpManager
             ' The other CSOMRequestManager files read the same manager under these names.
             _parentHttpRequestManager = httpManager
-            ek = httpManager
+            _contextManager = httpManager
             crm = httpManager
             _httpRequestManager = httpManager
         End Sub
