@@ -22,7 +22,7 @@ Imports Pelvera.Windows.Application.Logging
 
 Namespace Pelvera.SharePoint.Remoting.RequestManagement
 Partial Public Class CSOMRequestManager
-    Dim crm As HttpRequestManager
+    Dim _versionsManager As HttpRequestManager
     Friend Sub CollectFileVersions(request As IVersionCollectRequest)
         Dim url As String = String.Empty
 
@@ -30,7 +30,7 @@ Partial Public Class CSOMRequestManager
         Dim file As File
         Dim version As FileVersion
         Try
-            ctx = crm.CreateClientContext(request.Url)
+            ctx = _versionsManager.CreateClientContext(request.Url)
             Try
                 Try
                     file = ctx.Web.GetFileByServerRelativeUrl(request.FileUrl)
@@ -41,7 +41,7 @@ Partial Public Class CSOMRequestManager
                         ' Size is requested only when VersionFamily is above O365_ONLY; in the
                         ' other branch it stays unloaded, so VersionRequestResult must not depend
                         ' on it there.
-                        If crm.VersionFamily > SPVersionFamily.SharePoint2010 Then
+                        If _versionsManager.VersionFamily > SPVersionFamily.SharePoint2010 Then
                             ctx.Load(version, Function(w) w.Created, Function(w) w.CreatedBy, Function(w) w.Size, Function(w) w.Url, Function(w) w.IsCurrentVersion, Function(w) w.CheckInComment)
                         Else
                             ctx.Load(version, Function(w) w.Created, Function(w) w.CreatedBy, Function(w) w.Url, Function(w) w.IsCurrentVersion, Function(w) w.CheckInComment)
@@ -76,7 +76,7 @@ Partial Public Class CSOMRequestManager
         'Step 1) Connecting to the site
         Dim clientContext As ClientContext
         Try
-            clientContext = crm.CreateClientContext(web.Url)
+            clientContext = _versionsManager.CreateClientContext(web.Url)
             'End Step 1
 
             Try
@@ -91,9 +91,9 @@ Partial Public Class CSOMRequestManager
                     ' Only a 403 under the federated provider is retried, once, by refreshing
                     ' sign-in and reissuing the same query on the same context.
                     Dim webResponse As HttpWebResponse = TryCast(webEx.Response, HttpWebResponse)
-                    If webResponse IsNot Nothing AndAlso webResponse.StatusCode = HttpStatusCode.Forbidden AndAlso crm.Provider = STSProvider.Federated Then
+                    If webResponse IsNot Nothing AndAlso webResponse.StatusCode = HttpStatusCode.Forbidden AndAlso _versionsManager.Provider = STSProvider.Federated Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(CSOMRequestManager), "CollectList - extend", "Retry", DateTime.Now)
-                        crm.RefreshContext()
+                        _versionsManager.RefreshContext()
                         lists = clientContext.LoadQuery(Of List)(listCollection.Include(Function(item) item.SchemaXml))
                         clientContext.ExecuteQuery()
                     Else
@@ -107,7 +107,7 @@ Partial Public Class CSOMRequestManager
                     Try
                         ' Cancellation is checked before each list; lists already reported are
                         ' kept.
-                        If crm.CancelRequested Then
+                        If _versionsManager.CancelRequested Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(CSOMRequestManager), "CollectList", "User canceled the list enumeration process")
                             Exit For
                         End If

@@ -26,7 +26,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ' The other CSOMRequestManager files read the same manager under these names.
             _parentHttpRequestManager = httpManager
             _contextManager = httpManager
-            crm = httpManager
+            _versionsManager = httpManager
             _httpRequestManager = httpManager
         End Sub
 
