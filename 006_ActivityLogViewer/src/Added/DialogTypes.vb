@@ -71,6 +71,6 @@ Namespace App.Dialogs
     End Class
 
     Partial Public Class DelimiterOptionsForm
-        Private OvKoI As SettingsStore
+        Private savedSettings As SettingsStore
     End Class
 End Namespace

@@ -2,22 +2,22 @@ Namespace App.Dialogs
 Public Class DelimiterOptionsForm
     Public Sub New()
         InitializeComponent()
-        OvKoI = New SettingsStore()
+        savedSettings = New SettingsStore()
     End Sub
     ''' <summary>
     ''' Preselects the button matching the saved delimiter. Any value other than the two known ones
     ''' selects Others and fills the custom character box.
     ''' </summary>
     Private Sub Dialog_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        If Not OvKoI Is Nothing Then
-            Select Case OvKoI.GetListDelimiter()
+        If Not savedSettings Is Nothing Then
+            Select Case savedSettings.GetListDelimiter()
                 Case StringTable.Text8200L2()
                     Me.CommaRadioButton.Checked = True
                 Case StringTable.Text13014L2()
                     Me.TabRadioButton.Checked = True
                 Case Else
                     Me.OthersRadioButton.Checked = True
-                    DelimiterTextBox.Text = OvKoI.GetListDelimiter()
+                    DelimiterTextBox.Text = savedSettings.GetListDelimiter()
             End Select
         End If
     End Sub
