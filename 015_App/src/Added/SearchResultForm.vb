@@ -19,7 +19,7 @@ Partial Public Class SearchResultForm
     Private ReadOnly resultsListView As New ListView()
     Friend WithEvents processStatusUpdater As New WizardViews.ProcessStatusReporter(True)
     ''' <summary>True while the form waits for results; the collector drops results that arrive after.</summary>
-    Friend any As Boolean
+    Friend waitingForResults As Boolean
     ''' <summary>The connected source web.</summary>
     Friend remotingClient As SPWeb
     Private query As Search.Query
@@ -55,12 +55,12 @@ Partial Public Class SearchResultForm
             query.EnableStemming = rules.EnableStemming
             query.TrimDuplicates = rules.TrimDuplicates
             query.IncludeRelevanceResults = rules.IncludeRelevanceResults
-            any = True
+            waitingForResults = True
             processStatusUpdater.Run(Me, NameOf(Search), Nothing)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
-            any = False
+            waitingForResults = False
         End Try
     End Sub
 

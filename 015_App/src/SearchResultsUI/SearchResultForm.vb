@@ -37,7 +37,7 @@ Partial Public Class SearchResultForm
                     m_form.processStatusUpdater.Reset()
                 End If
 
-                If m_form.any Then
+                If m_form.waitingForResults Then
                     loadResultsHandler.Invoke(val.GetSearchResult(), val.GetLocationUrls(), val.GetMultipleValuefields(), val.GetSearchCountInServer())
                 Else
                     ' The results are dropped and the outstanding list-data request is cancelled.
