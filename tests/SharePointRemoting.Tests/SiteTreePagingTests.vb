@@ -42,10 +42,10 @@ Public Class SiteTreePagingTests
             tree.LoadResources()
 
             Dim admin As FolderTreeNode = CType(tree.Nodes(0), FolderTreeNode)
-            Assert.Equal(SPTreeNodeType.OneDriveAdminWeb, admin.ddh)
+            Assert.Equal(SPTreeNodeType.OneDriveAdminWeb, admin.NodeKind)
             admin.Expand()
             Dim firstPage As List(Of FolderTreeNode) = admin.Nodes.Cast(Of FolderTreeNode)().ToList()
-            Assert.Equal({"OneDrive ann", "OneDrive bob"}, firstPage.Where(Function(n) n.ddh = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
+            Assert.Equal({"OneDrive ann", "OneDrive bob"}, firstPage.Where(Function(n) n.NodeKind = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
             Assert.Equal(host & "/personal/bob", firstPage.Single(Function(n) n.Text = "OneDrive bob").ddi)
             Assert.Equal(3, tree.TotalUserCount)
 
@@ -53,14 +53,14 @@ Public Class SiteTreePagingTests
             ' collection through the administration centre and no longer is afterwards.
             Dim ann As FolderTreeNode = firstPage.Single(Function(n) n.Text = "OneDrive ann")
             ann.Expand()
-            Assert.Contains("Documents", ann.Nodes.Cast(Of FolderTreeNode)().Where(Function(n) n.ddh = SPTreeNodeType.Library).Select(Function(n) n.Text))
+            Assert.Contains("Documents", ann.Nodes.Cast(Of FolderTreeNode)().Where(Function(n) n.NodeKind = SPTreeNodeType.Library).Select(Function(n) n.Text))
             Assert.False(manager.IsSiteCollectionAdmin(host & "/personal/ann", ""))
 
-            tree.RefreshNodeChildren(firstPage.Single(Function(n) n.ddh = SPTreeNodeType.DownArrow))
+            tree.RefreshNodeChildren(firstPage.Single(Function(n) n.NodeKind = SPTreeNodeType.DownArrow))
             Dim secondPage As List(Of FolderTreeNode) = admin.Nodes.Cast(Of FolderTreeNode)().ToList()
-            Assert.Equal({"OneDrive cid"}, secondPage.Where(Function(n) n.ddh = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
-            Assert.DoesNotContain(secondPage, Function(n) n.ddh = SPTreeNodeType.DownArrow)
-            Assert.Equal(0, CInt(secondPage.Single(Function(n) n.ddh = SPTreeNodeType.UpArrow).Tag))
+            Assert.Equal({"OneDrive cid"}, secondPage.Where(Function(n) n.NodeKind = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
+            Assert.DoesNotContain(secondPage, Function(n) n.NodeKind = SPTreeNodeType.DownArrow)
+            Assert.Equal(0, CInt(secondPage.Single(Function(n) n.NodeKind = SPTreeNodeType.UpArrow).Tag))
         End Using
     End Sub
 

@@ -34,7 +34,7 @@ Namespace App.Lists
             _values = values
         End Sub
 
-        Public ReadOnly Property ddh As SPTreeNodeType
+        Public ReadOnly Property NodeKind As SPTreeNodeType
             Get
                 Return Type
             End Get
@@ -90,7 +90,7 @@ Namespace App.Lists
                 roots.Add(New FolderTreeNode(SPTreeNodeType.OneDriveAdminWeb, AdminCenterUrl, AdminCenterUrl, CType(Nothing, List(Of String))))
             End If
             For Each root As FolderTreeNode In roots
-                root.SetNodeImage(root.ddh)
+                root.SetNodeImage(root.NodeKind)
                 root.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, SharePointDefinition.ResourceStrings.fli(), CType(Nothing, List(Of String))))
                 Invoke(New AddChildDelegate(AddressOf Nodes.Add), root)
             Next

@@ -103,7 +103,7 @@ Public Class SiteExplorerControl
         ExplorerTreeView.Nodes.Clear()
 
         ' add root
-        Dim sptRoot As New ItemKey(tNode.ddh, tNode.Text, tNode.jtp, tNode.t8m7L)
+        Dim sptRoot As New ItemKey(tNode.NodeKind, tNode.Text, tNode.jtp, tNode.t8m7L)
         sptRoot.FileTag = tNode.FileTag
         sptRoot.IconIndex = tNode.IconIndex
         sptRoot.BaseTypeText = tNode.BaseTypeText
@@ -113,7 +113,7 @@ Public Class SiteExplorerControl
         ExplorerTreeView.Nodes.Add(sptRoot)
 
         For Each node As ItemKey In tNode.Nodes
-            Dim newNode As New ItemKey(node.ddh, node.Text, node.jtp, node.t8m7L)
+            Dim newNode As New ItemKey(node.NodeKind, node.Text, node.jtp, node.t8m7L)
             newNode.FileTag = node.FileTag
             newNode.IconIndex = node.IconIndex
             newNode.BaseTypeText = node.BaseTypeText
@@ -295,7 +295,7 @@ Public Class SiteExplorerControl
     End Sub
 
     Private Sub LoadAreaNode(tNode As ItemKey, cancelToken As CancellationToken)
-        If tNode IsNot Nothing AndAlso tNode.ddh = SPTreeNodeType.Area Then
+        If tNode IsNot Nothing AndAlso tNode.NodeKind = SPTreeNodeType.Area Then
             Dim web As SharePointWeb = Nothing
             Try
                 ' This runs on a worker task, so control updates are marshalled when a handle
@@ -335,7 +335,7 @@ Public Class SiteExplorerControl
     End Sub
 
     Private Sub LoadWebNode(tNode As ItemKey, cancelToken As CancellationToken)
-        If tNode IsNot Nothing AndAlso (tNode.ddh = SPTreeNodeType.Site Or tNode.ddh = SPTreeNodeType.Web) Then
+        If tNode IsNot Nothing AndAlso (tNode.NodeKind = SPTreeNodeType.Site Or tNode.NodeKind = SPTreeNodeType.Web) Then
             ' A web already stored in the node's Tag is reused. Otherwise it is fetched using the
             ' node's URL.
             Dim web As SharePointWeb = CType(IIf(tNode.Tag Is Nothing, Nothing, CType(tNode.Tag, SharePointWeb)), SharePointWeb)
@@ -377,7 +377,7 @@ Public Class SiteExplorerControl
     End Sub
 
     Private Sub LoadLibraryNode(tNode As ItemKey, keepNodes As Boolean, cancelToken As CancellationToken, Optional collectFilesOnly As Boolean = False)
-        If tNode IsNot Nothing AndAlso (tNode.ddh = SPTreeNodeType.Library Or tNode.ddh = SPTreeNodeType.Folder Or tNode.ddh = SPTreeNodeType.DownArrow) Then
+        If tNode IsNot Nothing AndAlso (tNode.NodeKind = SPTreeNodeType.Library Or tNode.NodeKind = SPTreeNodeType.Folder Or tNode.NodeKind = SPTreeNodeType.DownArrow) Then
             Try
                 If Me.IsHandleCreated Then
                     Me.BeginInvoke(New PagingUpdateDelegate(Sub()
@@ -442,7 +442,7 @@ Public Class SiteExplorerControl
         ' the task starts.
         Dim expandTask As System.Threading.Tasks.Task = System.Threading.Tasks.Task.Factory.StartNew(
             Sub()
-                Select Case expandedNode.ddh
+                Select Case expandedNode.NodeKind
                     Case SPTreeNodeType.Area
                         ' Only load children the first time. A node made by the callbacks here
                         ' starts with a single "Loading..." placeholder child, so a descendant
@@ -492,7 +492,7 @@ Public Class SiteExplorerControl
 
             ' The Files tab is shown only for library and folder nodes, and it is put back at
             ' index 1 from the saved page.
-            If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.Library Or node.ddh = SPTreeNodeType.Folder) Then
+            If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Library Or node.NodeKind = SPTreeNodeType.Folder) Then
                 If MainTabControl.TabPages.Count = 1 Then
                     MainTabControl.TabPages.Insert(1, _treeNodeCloned)
                 End If
@@ -512,7 +512,7 @@ Public Class SiteExplorerControl
 
         Dim selectTask As System.Threading.Tasks.Task = System.Threading.Tasks.Task.Factory.StartNew(
             Sub()
-                Select Case node.ddh
+                Select Case node.NodeKind
                     Case SPTreeNodeType.UpArrow
                         ' The up-arrow reloads the parent library with the current position
                         ' unchanged, keeping the nodes it already has.
@@ -577,7 +577,7 @@ Public Class SiteExplorerControl
         Dim cancelToken As CancellationToken = _treeCancellation.Token
         Dim refreshTask As System.Threading.Tasks.Task = System.Threading.Tasks.Task.Factory.StartNew(
             Sub()
-                Select Case _selectedNode.ddh
+                Select Case _selectedNode.NodeKind
                     Case SPTreeNodeType.Area
                         LoadAreaNode(_selectedNode, cancelToken)
                     Case SPTreeNodeType.Web

@@ -73,13 +73,13 @@ Public Class FilterListView
     Friend Sub AddItem(ByVal node As ItemKey)
         ' Folders are dropped here when ShowFolders is off, before any filtering. Invoke adds the
         ' item on the UI thread and requires the control's handle to exist.
-        If _showFolders OrElse node.ddh <> SPTreeNodeType.Folder Then
+        If _showFolders OrElse node.NodeKind <> SPTreeNodeType.Folder Then
             Me.Invoke(New ItemAddHandler(AddressOf Items.Add), New ListItem2(node))
         End If
     End Sub
 
     Friend Sub AddItemWithText(ByVal node As ItemKey, ByVal text As String)
-        If _showFolders OrElse node.ddh <> SPTreeNodeType.Folder Then
+        If _showFolders OrElse node.NodeKind <> SPTreeNodeType.Folder Then
             Dim item As ListItem2 = New ListItem2(node)
             item.SubItems.Add(text)
             Me.Invoke(New ItemAddHandler(AddressOf Items.Add), item)
@@ -87,7 +87,7 @@ Public Class FilterListView
     End Sub
 
     Friend Sub AddItemWithSubItems(ByVal node As ItemKey, ByVal subItems As String())
-        If _showFolders OrElse node.ddh <> SPTreeNodeType.Folder Then
+        If _showFolders OrElse node.NodeKind <> SPTreeNodeType.Folder Then
             Dim item As ListItem2 = New ListItem2(node)
             For Each s As String In subItems
                 item.SubItems.Add(s)
@@ -97,7 +97,7 @@ Public Class FilterListView
     End Sub
 
     Friend Sub AddItemWithValues(ByVal node As ItemKey, ByVal values As Object())
-        If _showFolders OrElse node.ddh <> SPTreeNodeType.Folder Then
+        If _showFolders OrElse node.NodeKind <> SPTreeNodeType.Folder Then
             ' A mode of -1 means no filtering. The tooltip is set only on this path, so filtered
             ' items have none.
             If (_filterMode = -1) Then
@@ -249,7 +249,7 @@ Public Class FilterListView
     End Sub
 
     Friend Sub AddItemFromList(ByVal node As ItemKey, ByVal values As System.Collections.ArrayList)
-        If _showFolders OrElse node.ddh <> SPTreeNodeType.Folder Then
+        If _showFolders OrElse node.NodeKind <> SPTreeNodeType.Folder Then
             Dim item As ListItem2 = New ListItem2(node)
             For Each s As String In values
                 item.SubItems.Add(s)
@@ -391,7 +391,7 @@ Public Class FilterListView
                 ' only containers.
                 If Not li.Tag Is Nothing AndAlso TypeOf li.Tag Is ItemKey Then
                     Dim fs As ItemKey = li.Tag
-                    If (fs.ddh <> SPTreeNodeType.File) Then
+                    If (fs.NodeKind <> SPTreeNodeType.File) Then
                         ' The node is made visible in the tree before it is selected, so the tree
                         ' scrolls to it.
                         fs.EnsureVisible()

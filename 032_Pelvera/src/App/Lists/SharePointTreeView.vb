@@ -414,7 +414,7 @@ Namespace App.Lists
         Public Sub OpenLibrary(ByVal node As FolderTreeNode)
             ' Only a Library can become the root, and only while MaxLoadLevel lies past Library so
             ' its folders can still load.
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.Library AndAlso node.ddh < MaxLoadLevel Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.Library AndAlso node.NodeKind < MaxLoadLevel Then
                 node.Nodes.Clear()
                 node.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, ResourceStrings.fli(), CType(Nothing, List(Of String))))
                 ' The library becomes the only root and the root type becomes Library, which also
@@ -492,7 +492,7 @@ Namespace App.Lists
                         End If
                         ' Arrow nodes always page through LoadNode, even after the branch above
                         ' has handled them.
-                        If node.ddh = SPTreeNodeType.UpArrow OrElse node.ddh = SPTreeNodeType.DownArrow Then
+                        If node.NodeKind = SPTreeNodeType.UpArrow OrElse node.NodeKind = SPTreeNodeType.DownArrow Then
                             LoadNode(node)
                         End If
                         ' Return still passes through Finally, so EndUpdate runs for both the tree
@@ -558,7 +558,7 @@ Namespace App.Lists
             Dim collector As PersonalSiteCollector = Nothing
             Try
                 Dim skipCount As Integer
-                If node.ddh = SPTreeNodeType.DownArrow Then
+                If node.NodeKind = SPTreeNodeType.DownArrow Then
                     ' The down arrow carries no Tag; the next page starts from CurrentPage, the
                     ' last PassedCount value reported by PersonalSiteCollector.OnCollect.
                     collector = New PersonalSiteCollector(Me, CType(node.Parent, FolderTreeNode), CurrentPage, PageSize)
@@ -566,7 +566,7 @@ Namespace App.Lists
                     ' the previous page and both arrows before the collector adds the new page
                     ' there.
                     ClearNodes(CType(node.Parent, FolderTreeNode))
-                ElseIf node.ddh = SPTreeNodeType.UpArrow Then
+                ElseIf node.NodeKind = SPTreeNodeType.UpArrow Then
                     ' The up arrow's Tag holds the skip count EnableArrow stored. IIf evaluates
                     ' both branches, but CInt(Nothing) is 0, so a missing Tag gives 0; a negative
                     ' count is raised to 0 below.
@@ -611,7 +611,7 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadArea(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.Area Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.Area Then
                 Dim web As SharePointWeb = Nothing
                 processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezm()) & node.ddi & ResourceStrings.λ())
                 Try
@@ -643,7 +643,7 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadWeb(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.Site Or node.ddh = SPTreeNodeType.Web Or node.ddh = SPTreeNodeType.OneDrivePersonalSites) Then
+            If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Site Or node.NodeKind = SPTreeNodeType.Web Or node.NodeKind = SPTreeNodeType.OneDrivePersonalSites) Then
                 Dim web As SharePointWeb = Nothing
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
                 Try
@@ -691,7 +691,7 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadOneDriveAdmin(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                 Dim web As SharePointWeb = Nothing
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
                 Try
@@ -700,7 +700,7 @@ Namespace App.Lists
                         _progressTotal = 100
                         _progressBase = 0
                         processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.ddi & ResourceStrings.λ(), -1)
-                        If node.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+                        If node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                             CollectPersonalSites(node, web)
                         End If
                         processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.ddi & ResourceStrings.λ(), 100)
@@ -724,7 +724,7 @@ Namespace App.Lists
             ' Used for arrow nodes: the web is opened from the parent OneDriveAdminWeb node, while
             ' the arrow node itself goes to CollectPersonalSites so it can tell which arrow was
             ' used.
-            If node IsNot Nothing AndAlso parentNode IsNot Nothing AndAlso parentNode.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+            If node IsNot Nothing AndAlso parentNode IsNot Nothing AndAlso parentNode.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                 Dim web As SharePointWeb = Nothing
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & parentNode.ddi & ResourceStrings.λ())
                 Try
@@ -733,7 +733,7 @@ Namespace App.Lists
                         _progressTotal = 100
                         _progressBase = 0
                         processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.ddi & ResourceStrings.λ(), -1)
-                        If parentNode.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+                        If parentNode.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                             CollectPersonalSites(node, web)
                         End If
                         processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.ddi & ResourceStrings.λ(), 100)
@@ -753,7 +753,7 @@ Namespace App.Lists
         End Sub
 
         Private Sub LoadPersonalSite(ByVal node As FolderTreeNode)
-            If node IsNot Nothing AndAlso node.ddh = SPTreeNodeType.OneDrivePersonalSites Then
+            If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.OneDrivePersonalSites Then
                 Dim web As SharePointWeb = Nothing
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
                 Try
@@ -801,7 +801,7 @@ Namespace App.Lists
             ' And binds tighter than Or here, so a Library always passes while a Folder passes
             ' only when _isViewQueryEnabled is False. Once a ViewRequested handler turns the view
             ' query on, later folder loads stop at this check.
-            If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.Library Or node.ddh = SPTreeNodeType.Folder And Not _isViewQueryEnabled) Then
+            If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Library Or node.NodeKind = SPTreeNodeType.Folder And Not _isViewQueryEnabled) Then
                 ' Cancel is offered only while folders load; Finally turns it off again.
                 processStatusUpdater.CanCancel = True
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
@@ -856,7 +856,7 @@ Namespace App.Lists
                     Dim collector As New FolderCollector(Me, node)
                     ' Folders of a list whose template type is 108 load files only, whatever the
                     ' caller passed.
-                    If node.ddh = SPTreeNodeType.Folder AndAlso _viewType = 108 Then
+                    If node.NodeKind = SPTreeNodeType.Folder AndAlso _viewType = 108 Then
                         filesOnly = True
                     End If
                     If filesOnly Then
@@ -890,16 +890,16 @@ Namespace App.Lists
                 Dim index As Integer
                 Dim adminAdded As Boolean
                 Try
-                    If node.ddh <= MaxLoadLevel Then
+                    If node.NodeKind <= MaxLoadLevel Then
                         _progressBase = 0
                         index = _progressBase
-                        If node.ddh = SPTreeNodeType.Library Or node.ddh = SPTreeNodeType.Folder Then
+                        If node.NodeKind = SPTreeNodeType.Library Or node.NodeKind = SPTreeNodeType.Folder Then
                             ' With UseFilesOnlyLoad the existing children are listed first and
                             ' then only files are fetched; otherwise the children are cleared and
                             ' everything is fetched again.
                             If UseFilesOnlyLoad Then
                                 _progressTotal = CInt(node.Tag)
-                                If node.ddh <= MaxLoadLevel Then
+                                If node.NodeKind <= MaxLoadLevel Then
                                     childNode = CType(node.FirstNode, FolderTreeNode)
                                     Do While childNode IsNot Nothing
                                         index += 1
@@ -952,7 +952,7 @@ Namespace App.Lists
                                 ' the third reports CInt(37.5) = 38, since CInt rounds halves to
                                 ' even.
                                 _progressTotal = node.GetNodeCount(False)
-                                If node.ddh <= MaxLoadLevel Then
+                                If node.NodeKind <= MaxLoadLevel Then
                                     childNode = CType(node.FirstNode, FolderTreeNode)
                                     Do While childNode IsNot Nothing
                                         index += 1
@@ -978,11 +978,11 @@ Namespace App.Lists
         Private Sub LoadNode(ByVal node As FolderTreeNode)
             If node IsNot Nothing Then
                 ' Node types past MaxLoadLevel skip the Select below.
-                If node.ddh <= MaxLoadLevel Then
+                If node.NodeKind <= MaxLoadLevel Then
                     Dim adminUrl As String
                     Dim adminAdded As Boolean
                     Dim credentials As System.Net.NetworkCredential
-                    Select Case node.ddh
+                    Select Case node.NodeKind
                         Case SPTreeNodeType.Root
                             LoadRoot(node)
                         Case SPTreeNodeType.PortalSite
@@ -1020,13 +1020,13 @@ Namespace App.Lists
                     End Select
                 End If
                 ' This second dispatch ignores MaxLoadLevel; arrow nodes are handled only here.
-                If node.ddh = SPTreeNodeType.OneDriveAdminWeb Then
+                If node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                     LoadOneDriveAdmin(node)
-                ElseIf node.ddh = SPTreeNodeType.OneDrivePersonalSites Then
+                ElseIf node.NodeKind = SPTreeNodeType.OneDrivePersonalSites Then
                     LoadPersonalSite(node)
-                ElseIf node.ddh = SPTreeNodeType.UpArrow Then
+                ElseIf node.NodeKind = SPTreeNodeType.UpArrow Then
                     LoadPersonalSitesPage(node)
-                ElseIf node.ddh = SPTreeNodeType.DownArrow Then
+                ElseIf node.NodeKind = SPTreeNodeType.DownArrow Then
                     LoadPersonalSitesPage(node)
                 End If
             End If
@@ -1042,7 +1042,7 @@ Namespace App.Lists
                     If firstChild IsNot Nothing Then
                         ' A Search-type first child marks a node that has not been loaded;
                         ' ReloadNode, OpenLibrary and the collectors add it.
-                        If firstChild.ddh = SPTreeNodeType.Search Then
+                        If firstChild.NodeKind = SPTreeNodeType.Search Then
                             _loadPending = True
                             StartProcess(node, "")
                             ' The placeholder is removed only after the load, so while it runs the
@@ -1061,12 +1061,12 @@ Namespace App.Lists
                             StartProcess(node, "")
                             Return
                         End If
-                        If node.ddh = SPTreeNodeType.DownArrow OrElse node.ddh = SPTreeNodeType.UpArrow Then
+                        If node.NodeKind = SPTreeNodeType.DownArrow OrElse node.NodeKind = SPTreeNodeType.UpArrow Then
                             StartProcess(node, "")
                         End If
                     End If
                 Catch ex As Exception
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fms(), ex.Message, node.ddi, node.ddh)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fms(), ex.Message, node.ddi, node.NodeKind)
                 Finally
                     Cursor.Current = Cursors.Default
                 End Try
@@ -1160,11 +1160,11 @@ Namespace App.Lists
                             ExpandNodeContent(node)
                             Return
                         End If
-                        If node.ddh = SPTreeNodeType.DownArrow OrElse node.ddh = SPTreeNodeType.UpArrow Then
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.jwe(), node.ddh)
+                        If node.NodeKind = SPTreeNodeType.DownArrow OrElse node.NodeKind = SPTreeNodeType.UpArrow Then
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.jwe(), node.NodeKind)
                             ' Arrow nodes react to keyboard selection only while Enabled.
                             If node.Enabled Then
-                                ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.fna(), node.ddh)
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Ҝ(), ResourceStrings.fna(), node.NodeKind)
                                 ExpandNodeContent(node)
                             End If
                         End If
@@ -1177,7 +1177,7 @@ Namespace App.Lists
                                 node.Expand()
                             End If
                             ExpandNodeContent(node)
-                        ElseIf node.ddh = SPTreeNodeType.DownArrow OrElse node.ddh = SPTreeNodeType.UpArrow Then
+                        ElseIf node.NodeKind = SPTreeNodeType.DownArrow OrElse node.NodeKind = SPTreeNodeType.UpArrow Then
                             ExpandNodeContent(node)
                         End If
                 End Select
@@ -1279,7 +1279,7 @@ Namespace App.Lists
                 ' Extra width for the bold, underlined link font; only the arrow branch uses these
                 ' bounds.
                 bounds.Width += 10
-                If node IsNot Nothing AndAlso (node.ddh = SPTreeNodeType.DownArrow Or node.ddh = SPTreeNodeType.UpArrow) Then
+                If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.DownArrow Or node.NodeKind = SPTreeNodeType.UpArrow) Then
                     linkColor = Color.Blue
                     linkFont = New Font(ResourceStrings.fhj(), 8.0F, FontStyle.Bold Or FontStyle.Underline)
                     TextRenderer.DrawText(e.Graphics, e.Node.Text, linkFont, bounds, linkColor, Color.Transparent, TextFormatFlags.VerticalCenter)
