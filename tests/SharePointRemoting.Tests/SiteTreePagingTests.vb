@@ -46,7 +46,7 @@ Public Class SiteTreePagingTests
             admin.Expand()
             Dim firstPage As List(Of FolderTreeNode) = admin.Nodes.Cast(Of FolderTreeNode)().ToList()
             Assert.Equal({"OneDrive ann", "OneDrive bob"}, firstPage.Where(Function(n) n.NodeKind = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
-            Assert.Equal(host & "/personal/bob", firstPage.Single(Function(n) n.Text = "OneDrive bob").ddi)
+            Assert.Equal(host & "/personal/bob", firstPage.Single(Function(n) n.Text = "OneDrive bob").NodeUrl)
             Assert.Equal(3, tree.TotalUserCount)
 
             ' Opening a personal site lists its libraries: the user, no administrator of it, is made one for the

@@ -40,7 +40,7 @@ Namespace App.Lists
             End Get
         End Property
 
-        Public Property ddi As String
+        Public Property NodeUrl As String
             Get
                 Return Url
             End Get
@@ -106,7 +106,7 @@ Namespace App.Lists
                 _processed += 1
                 _title = list.Attributes("Title").Value
                 _listGuid = New Guid(list.Attributes("ID").Value)
-                _currentNode = New FolderTreeNode(SPTreeNodeType.Library, _title, _listGuid, _parentNode.ddi, Nothing, If(rootFolder Is Nothing, "/", rootFolder.Value), "/")
+                _currentNode = New FolderTreeNode(SPTreeNodeType.Library, _title, _listGuid, _parentNode.NodeUrl, Nothing, If(rootFolder Is Nothing, "/", rootFolder.Value), "/")
                 _currentNode.SetNodeImage(CInt(list.Attributes("ServerTemplate").Value), -1)
                 If _tree.MaxLoadLevel > SPTreeNodeType.Library Then
                     _currentNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, SharePointDefinition.ResourceStrings.fli(), CType(Nothing, List(Of String))))

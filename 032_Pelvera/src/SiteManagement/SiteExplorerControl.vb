@@ -319,7 +319,7 @@ Public Class SiteExplorerControl
                     tNode.Nodes.Clear()
                 End If
 
-                web = RequestManager.LegacyCollector.ConnectWeb(tNode.ddi, Nothing, False)
+                web = RequestManager.LegacyCollector.ConnectWeb(tNode.NodeUrl, Nothing, False)
                 CollectSubAreas(tNode, cancelToken)
                 CollectLists(tNode, web, cancelToken)
             Catch ee As Exception
@@ -353,9 +353,9 @@ Public Class SiteExplorerControl
                     ' Version values up to 1 use the legacy collector, and higher values use the
                     ' modern one.
                     If CInt(RequestManager.SharePointVersion) <= 1 Then
-                        web = RequestManager.LegacyCollector.ConnectWeb(tNode.ddi, Nothing, False)
+                        web = RequestManager.LegacyCollector.ConnectWeb(tNode.NodeUrl, Nothing, False)
                     Else
-                        web = RequestManager.ModernCollector.ConnectWeb(tNode.ddi, Nothing)
+                        web = RequestManager.ModernCollector.ConnectWeb(tNode.NodeUrl, Nothing)
                     End If
                 End If
 
@@ -747,7 +747,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _parentNode.ddi
+                Return _parentNode.NodeUrl
             End Get
         End Property
 
@@ -865,7 +865,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _parentNode.ddi
+                Return _parentNode.NodeUrl
             End Get
         End Property
     End Class
@@ -977,7 +977,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _parentNode.ddi
+                Return _parentNode.NodeUrl
             End Get
         End Property
     End Class
@@ -1091,7 +1091,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property Url As String Implements IRemoteOperation.Url
             Get
-                Return _libraryNode.ddi
+                Return _libraryNode.NodeUrl
             End Get
         End Property
 

@@ -613,16 +613,16 @@ Namespace App.Lists
         Private Sub LoadArea(ByVal node As FolderTreeNode)
             If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.Area Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezm()) & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezm()) & node.NodeUrl & ResourceStrings.λ())
                 Try
                     ' Areas are always opened through LegacyCollector, whatever SharePointVersion
                     ' is.
-                    web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
+                    web = RequestManager.LegacyCollector.ConnectWeb(node.NodeUrl, Nothing, False)
                     _progressTotal = 100
-                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.foa() & node.ddi & ResourceStrings.λ())
+                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.foa() & node.NodeUrl & ResourceStrings.λ())
                     _progressBase = 0
                     CollectSubAreas(node)
-                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), -1)
+                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), -1)
                     ' This offset reaches only collectors built after it: the AreaCollector above
                     ' already captured 0, and the ListXmlCollector built in CollectLists captures
                     ' 10.
@@ -630,7 +630,7 @@ Namespace App.Lists
                     If MaxLoadLevel >= SPTreeNodeType.Library Then
                         CollectLists(node, web)
                     End If
-                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), 100)
+                    processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), 100)
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fob(), ex.Message)
                 Finally
@@ -645,22 +645,22 @@ Namespace App.Lists
         Private Sub LoadWeb(ByVal node As FolderTreeNode)
             If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Site Or node.NodeKind = SPTreeNodeType.Web Or node.NodeKind = SPTreeNodeType.OneDrivePersonalSites) Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
                     ' The match ignores case, surrounding spaces and trailing slashes, so
                     ' "/sites/a/" and "/sites/A" reuse _currentWeb without a fetch. The Finally
                     ' below resets whichever web was used, _currentWeb included.
-                    If _currentWeb IsNot Nothing AndAlso String.Equals(node.ddi.Trim().TrimEnd("/"c), _currentWeb.SiteUrl.Trim().TrimEnd("/"c), StringComparison.InvariantCultureIgnoreCase) Then
+                    If _currentWeb IsNot Nothing AndAlso String.Equals(node.NodeUrl.Trim().TrimEnd("/"c), _currentWeb.SiteUrl.Trim().TrimEnd("/"c), StringComparison.InvariantCultureIgnoreCase) Then
                         web = _currentWeb
                     ElseIf RequestManager.SharePointVersion <= 1 Then
-                        web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
+                        web = RequestManager.LegacyCollector.ConnectWeb(node.NodeUrl, Nothing, False)
                     Else
-                        web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                        web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                     End If
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), -1)
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.ead(), ResourceStrings.fnv(), DateTime.Now.ToString(ResourceStrings.edf(), System.Globalization.CultureInfo.InvariantCulture))
                         If MaxLoadLevel >= SPTreeNodeType.Library Then
                             CollectLists(node, web)
@@ -669,13 +669,13 @@ Namespace App.Lists
                         ' Set after CollectLists, so the list collector counts from 0 and only the
                         ' sub-web collector below starts from 10.
                         _progressBase = 10
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnx() & node.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnx() & node.NodeUrl & ResourceStrings.λ(), -1)
                         ' Sub-webs load only when LoadChildrenOnly is False, which is not the
                         ' default.
                         If MaxLoadLevel >= SPTreeNodeType.Web AndAlso Not LoadChildrenOnly Then
                             CollectSubWebs(node, web)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fny() & node.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fny() & node.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String = GetUserDisplayName()
@@ -693,17 +693,17 @@ Namespace App.Lists
         Private Sub LoadOneDriveAdmin(ByVal node As FolderTreeNode)
             If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
-                    web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                    web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.NodeUrl & ResourceStrings.λ(), -1)
                         If node.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                             CollectPersonalSites(node, web)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & node.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String
@@ -726,17 +726,17 @@ Namespace App.Lists
             ' used.
             If node IsNot Nothing AndAlso parentNode IsNot Nothing AndAlso parentNode.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & parentNode.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & parentNode.NodeUrl & ResourceStrings.λ())
                 Try
-                    web = RequestManager.ModernCollector.ConnectWeb(parentNode.ddi, Nothing)
+                    web = RequestManager.ModernCollector.ConnectWeb(parentNode.NodeUrl, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.NodeUrl & ResourceStrings.λ(), -1)
                         If parentNode.NodeKind = SPTreeNodeType.OneDriveAdminWeb Then
                             CollectPersonalSites(node, web)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.fnt()) & parentNode.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String
@@ -755,33 +755,33 @@ Namespace App.Lists
         Private Sub LoadPersonalSite(ByVal node As FolderTreeNode)
             If node IsNot Nothing AndAlso node.NodeKind = SPTreeNodeType.OneDrivePersonalSites Then
                 Dim web As SharePointWeb = Nothing
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
-                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fno() & node.ddi & ResourceStrings.λ())
-                    web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fno() & node.NodeUrl & ResourceStrings.λ())
+                    web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), -1)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), -1)
                         _progressBase = 10
                         Dim adminAdded As Boolean = False
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.ddi & ResourceStrings.λ())
-                        If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.NodeUrl & ResourceStrings.λ())
+                        If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.NodeUrl, "") Then
                             adminAdded = True
-                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
-                            ' The paired call takes the parent node's ddi with the site's ddi; the
+                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.NodeUrl & ResourceStrings.λ())
+                            ' The paired call takes the parent node's NodeUrl with the site's NodeUrl; the
                             ' False call below is made only when this True call was.
-                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).ddi, node.ddi, True)
+                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).NodeUrl, node.NodeUrl, True)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnp() & node.ddi & ResourceStrings.λ())
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnp() & node.NodeUrl & ResourceStrings.λ())
                         If MaxLoadLevel >= SPTreeNodeType.Library Then
                             CollectLists(node, web)
                         End If
                         If adminAdded Then
-                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.ddi & ResourceStrings.λ())
-                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).ddi, node.ddi, False)
+                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.NodeUrl & ResourceStrings.λ())
+                            RequestManager.ModernCollector.SetSiteAdmin(CType(node.Parent, FolderTreeNode).NodeUrl, node.NodeUrl, False)
                         End If
-                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.ddi & ResourceStrings.λ(), 100)
+                        processStatusUpdater.OnProcessStatusUpdate(_resources.GetString(ResourceStrings.ezk()) & node.NodeUrl & ResourceStrings.λ(), 100)
                     End If
                 Catch ex As Exception
                     Dim userName As String
@@ -804,7 +804,7 @@ Namespace App.Lists
             If node IsNot Nothing AndAlso (node.NodeKind = SPTreeNodeType.Library Or node.NodeKind = SPTreeNodeType.Folder And Not _isViewQueryEnabled) Then
                 ' Cancel is offered only while folders load; Finally turns it off again.
                 processStatusUpdater.CanCancel = True
-                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                 Try
                     _progressTotal = 1000
                     _progressBase = 0
@@ -822,18 +822,18 @@ Namespace App.Lists
                             ' Same version split as LoadWeb: above 1 uses ModernCollector,
                             ' otherwise LegacyCollector.
                             If RequestManager.SharePointVersion > 1 Then
-                                web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
+                                web = RequestManager.ModernCollector.ConnectWeb(node.NodeUrl, Nothing)
                             Else
-                                web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
+                                web = RequestManager.LegacyCollector.ConnectWeb(node.NodeUrl, Nothing, False)
                             End If
                             If web IsNot Nothing Then
                                 _viewDefinition = web.Version
-                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnj() & node.ddi & ResourceStrings.λ())
+                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnj() & node.NodeUrl & ResourceStrings.λ())
                                 Dim listDefinition As ListDefinition = web.GetSiteCollectionById(_lastAreaGuid.ToString())
                                 _viewTitle = listDefinition.ParentWebUrl
                                 _viewType = listDefinition.TemplateType
-                                _viewRequest = New ViewCollection2(node.ddi, listDefinition)
-                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnk() & node.ddi & ResourceStrings.λ())
+                                _viewRequest = New ViewCollection2(node.NodeUrl, listDefinition)
+                                processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnk() & node.NodeUrl & ResourceStrings.λ())
                                 RequestManager.DispatchCollectRequest(RequestType.CollectView, _viewRequest, False, "")
                                 ' Reset before raising ViewRequested, so when no handler sets the
                                 ' args no view is selected and the view query stays off.
@@ -860,18 +860,18 @@ Namespace App.Lists
                         filesOnly = True
                     End If
                     If filesOnly Then
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnl() & node.ddi & ResourceStrings.λ())
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnl() & node.NodeUrl & ResourceStrings.λ())
                         ' _isFolderLoadCancelled goes with every request, so a cancel during the
                         ' previous load reaches the next dispatch.
                         RequestManager.DispatchCollectRequest(RequestType.CollectFilesOnly, collector, _isFolderLoadCancelled, "")
                         Return
                     End If
-                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnm() & node.ddi & ResourceStrings.λ())
+                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnm() & node.NodeUrl & ResourceStrings.λ())
                     RequestManager.DispatchCollectRequest(RequestType.CollectFolderContent, collector, _isFolderLoadCancelled, "")
                     ' After the folder pass, the view-filtered mode adds a files-only pass with
                     ' the same collector, on SharePointVersion above 1 only.
                     If _useViewFilter Then
-                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
+                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.NodeUrl & ResourceStrings.λ())
                         If RequestManager.SharePointVersion > 1 Then
                             RequestManager.DispatchCollectRequest(RequestType.CollectFilesOnly, collector, _isFolderLoadCancelled, "")
                         End If
@@ -909,7 +909,7 @@ Namespace App.Lists
                                             ' LoadFolderContent stored (1000), so the 50th child
                                             ' reports 5; a node never loaded has no Tag, gets 0
                                             ' and reports no progress.
-                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.ddi & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
+                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.NodeUrl & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
                                         End If
                                         DetailView.AddItem(childNode)
                                         childNode = CType(childNode.NextNode, FolderTreeNode)
@@ -920,17 +920,17 @@ Namespace App.Lists
                                 Try
                                     ClearNodes(node)
                                     adminAdded = False
-                                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.ddi & ResourceStrings.λ())
-                                    If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
-                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
+                                    processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.NodeUrl & ResourceStrings.λ())
+                                    If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.NodeUrl, "") Then
+                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.NodeUrl & ResourceStrings.λ())
                                         ' Here the pair takes AdminCenterUrl and SiteCollectionUrl, as in
-                                        ' LoadNode, not the parent's ddi used for personal sites.
+                                        ' LoadNode, not the parent's NodeUrl used for personal sites.
                                         RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.SiteCollectionUrl, True)
                                         adminAdded = True
                                     End If
                                     LoadFolderContent(node, False)
                                     If adminAdded Then
-                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.ddi & ResourceStrings.λ())
+                                        processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnf() & node.NodeUrl & ResourceStrings.λ())
                                         RequestManager.ModernCollector.SetSiteAdmin(AdminCenterUrl, node.SiteCollectionUrl, False)
                                     End If
                                 Catch ex As Exception
@@ -957,7 +957,7 @@ Namespace App.Lists
                                     Do While childNode IsNot Nothing
                                         index += 1
                                         If _progressTotal > 0 Then
-                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.ddi & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
+                                            processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & childNode.NodeUrl & ResourceStrings.λ(), CInt(index / _progressTotal * 100))
                                         End If
                                         DetailView.AddItem(childNode)
                                         childNode = CType(childNode.NextNode, FolderTreeNode)
@@ -1006,7 +1006,7 @@ Namespace App.Lists
                                 ' load and with False after it; adminAdded keeps the second call
                                 ' tied to the first. ShowNodeInDetailView and LoadPersonalSite use
                                 ' the same pairing.
-                                If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
+                                If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.NodeUrl, "") Then
                                     adminAdded = True
                                     RequestManager.ModernCollector.SetSiteAdmin(adminUrl, node.SiteCollectionUrl, True)
                                 End If
@@ -1066,7 +1066,7 @@ Namespace App.Lists
                         End If
                     End If
                 Catch ex As Exception
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fms(), ex.Message, node.ddi, node.NodeKind)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.flp(), ResourceStrings.fms(), ex.Message, node.NodeUrl, node.NodeKind)
                 Finally
                     Cursor.Current = Cursors.Default
                 End Try
@@ -1337,7 +1337,7 @@ Namespace App.Lists
 
             Public ReadOnly Property Url As String Implements IAreaCollector.Url
                 Get
-                    Return _parentNode.ddi
+                    Return _parentNode.NodeUrl
                 End Get
             End Property
 
@@ -1432,7 +1432,7 @@ Namespace App.Lists
 
             Public ReadOnly Property Url As String Implements ICollectProgress.Url
                 Get
-                    Return _parentNode.ddi
+                    Return _parentNode.NodeUrl
                 End Get
             End Property
         End Class
@@ -1615,7 +1615,7 @@ Namespace App.Lists
 
             Public ReadOnly Property Url As String Implements IListCollector.Url
                 Get
-                    Return _parentNode.ddi
+                    Return _parentNode.NodeUrl
                 End Get
             End Property
 
@@ -1673,7 +1673,7 @@ Namespace App.Lists
 
             Public ReadOnly Property Url As String Implements ICollectListener.Url
                 Get
-                    Return _folderNode.ddi
+                    Return _folderNode.NodeUrl
                 End Get
             End Property
 
@@ -1842,7 +1842,7 @@ Namespace App.Lists
 
                         If resultNode IsNot Nothing Then
                             resultNode.ddk = ""
-                            resultNode.ddi = fileResult.Name
+                            resultNode.NodeUrl = fileResult.Name
                             ' _resultIndex / 100 * 100 equals _resultIndex, so the seventh result
                             ' reports 7.
                             _tree.processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fln(), CInt(_resultIndex / 100 * 100))
