@@ -49,7 +49,7 @@ Namespace App.Lists
             End Set
         End Property
 
-        Public ReadOnly Property ddj As Guid
+        Public ReadOnly Property NodeGuid As Guid
             Get
                 Return Guid
             End Get

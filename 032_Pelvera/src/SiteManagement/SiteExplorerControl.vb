@@ -741,7 +741,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property AreaGuid As Guid Implements IAreaCollector.AreaGuid
             Get
-                Return _parentNode.ddj
+                Return _parentNode.NodeGuid
             End Get
         End Property
 
@@ -1097,7 +1097,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property ListGuid As Guid Implements IListCollectSink.ListGuid
             Get
-                Return _libraryNode.ddj
+                Return _libraryNode.NodeGuid
             End Get
         End Property
 

@@ -812,11 +812,11 @@ Namespace App.Lists
                     ' UseFilesOnlyLoad is on.
                     node.Tag = _progressTotal
                     If _useViewFilter Then
-                        ' The list and its view are fetched again only when the node's ddj differs
+                        ' The list and its view are fetched again only when the node's NodeGuid differs
                         ' from the last one or ForceReload is set; ForceReload is used up by this
                         ' pass.
-                        If Not _lastAreaGuid.Equals(node.ddj) OrElse _forceReload Then
-                            _lastAreaGuid = node.ddj
+                        If Not _lastAreaGuid.Equals(node.NodeGuid) OrElse _forceReload Then
+                            _lastAreaGuid = node.NodeGuid
                             _forceReload = False
                             Dim web As SharePointWeb = Nothing
                             ' Same version split as LoadWeb: above 1 uses ModernCollector,
@@ -1331,7 +1331,7 @@ Namespace App.Lists
 
             Public ReadOnly Property AreaGuid As Guid Implements IAreaCollector.AreaGuid
                 Get
-                    Return _parentNode.ddj
+                    Return _parentNode.NodeGuid
                 End Get
             End Property
 
@@ -1679,7 +1679,7 @@ Namespace App.Lists
 
             Public ReadOnly Property ListGuid As Guid Implements ICollectListener.ListGuid
                 Get
-                    Return _folderNode.ddj
+                    Return _folderNode.NodeGuid
                 End Get
             End Property
 
