@@ -55,7 +55,7 @@ Namespace App.Lists
             End Get
         End Property
 
-        Public Property ddk As String
+        Public Property NodeRelativeUrl As String
             Get
                 Return RelativeUrl
             End Get

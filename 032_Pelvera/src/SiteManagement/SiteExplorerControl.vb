@@ -1022,12 +1022,12 @@ Public Class SiteExplorerControl
             ' Paging state lives on the owner control and is shared between loads. It is reset
             ' only when a different library or folder URL is loaded, compared case-insensitively.
             ' The history is restarted with the Nothing entry for the first page.
-            If Not String.Equals(libraryNode.ddk, owner.LastRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
+            If Not String.Equals(libraryNode.NodeRelativeUrl, owner.LastRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
                 _owner.PositionHistory.Clear()
                 _owner.PositionHistory.Add(Nothing)
                 _owner.CurrentPosition = Nothing
                 _owner.PageIndex = 0
-                owner.LastRelativeUrl = libraryNode.ddk
+                owner.LastRelativeUrl = libraryNode.NodeRelativeUrl
             End If
         End Sub
 
@@ -1085,7 +1085,7 @@ Public Class SiteExplorerControl
 
         Public ReadOnly Property RelativeUrl As String Implements IListCollectSink.RelativeUrl
             Get
-                Return _libraryNode.ddk
+                Return _libraryNode.NodeRelativeUrl
             End Get
         End Property
 

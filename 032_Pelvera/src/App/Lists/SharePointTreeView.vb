@@ -1667,7 +1667,7 @@ Namespace App.Lists
 
             Public ReadOnly Property RelativeUrl As String Implements ICollectListener.RelativeUrl
                 Get
-                    Return _folderNode.ddk
+                    Return _folderNode.NodeRelativeUrl
                 End Get
             End Property
 
@@ -1841,7 +1841,7 @@ Namespace App.Lists
                         End If
 
                         If resultNode IsNot Nothing Then
-                            resultNode.ddk = ""
+                            resultNode.NodeRelativeUrl = ""
                             resultNode.NodeUrl = fileResult.Name
                             ' _resultIndex / 100 * 100 equals _resultIndex, so the seventh result
                             ' reports 7.
