@@ -156,7 +156,7 @@ Namespace ActivityReports
                 dbc.CommandText = ReportStrings.cyq
                 totalLogRecords = Convert.ToInt64(dbc.ExecuteScalar())
 
-                atu.Text = totalRecords & ReportStrings.cxp
+                TotalRecordsLabel.Text = totalRecords & ReportStrings.cxp
 
                 G3fgMZ.Text = LibraryRecords & ReportStrings.cyc
 
