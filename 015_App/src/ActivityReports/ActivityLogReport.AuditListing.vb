@@ -162,7 +162,7 @@ Namespace ActivityReports
 
                 u4BFy.Text = ListRecords & ReportStrings.cxq
 
-                atv.Text = totalLogRecords & ReportStrings.cyd
+                TotalLogRecordsLabel.Text = totalLogRecords & ReportStrings.cyd
             Catch ex As Exception
                 Logging.LogManager.Instance.WriteToLog(ReportStrings.csc, ReportStrings.cyi, ReportStrings.cyy, ReportStrings.cwx, ex.Message)
             Finally

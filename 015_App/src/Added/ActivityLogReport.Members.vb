@@ -319,7 +319,7 @@ Namespace ActivityReports
         Private ReadOnly LblListoperationother As New Label()
         Private ReadOnly LblSiteoperationold As New Label()
         Private ReadOnly TotalRecordsLabel As New Label()
-        Private ReadOnly atv As New Label()
+        Private ReadOnly TotalLogRecordsLabel As New Label()
         Private ReadOnly u4BFy As New Label()
         Private ReadOnly G3fgMZ As New Label()
 
