@@ -160,7 +160,7 @@ Namespace ActivityReports
 
                 G3fgMZ.Text = LibraryRecords & ReportStrings.cyc
 
-                u4BFy.Text = ListRecords & ReportStrings.cxq
+                ListRecordsLabel.Text = ListRecords & ReportStrings.cxq
 
                 TotalLogRecordsLabel.Text = totalLogRecords & ReportStrings.cyd
             Catch ex As Exception

@@ -320,7 +320,7 @@ Namespace ActivityReports
         Private ReadOnly LblSiteoperationold As New Label()
         Private ReadOnly TotalRecordsLabel As New Label()
         Private ReadOnly TotalLogRecordsLabel As New Label()
-        Private ReadOnly u4BFy As New Label()
+        Private ReadOnly ListRecordsLabel As New Label()
         Private ReadOnly G3fgMZ As New Label()
 
         ' The writers' running state.
