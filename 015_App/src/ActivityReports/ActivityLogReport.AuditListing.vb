@@ -158,7 +158,7 @@ Namespace ActivityReports
 
                 TotalRecordsLabel.Text = totalRecords & ReportStrings.cxp
 
-                G3fgMZ.Text = LibraryRecords & ReportStrings.cyc
+                LibraryRecordsLabel.Text = LibraryRecords & ReportStrings.cyc
 
                 ListRecordsLabel.Text = ListRecords & ReportStrings.cxq
 

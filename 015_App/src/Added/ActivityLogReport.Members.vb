@@ -321,7 +321,7 @@ Namespace ActivityReports
         Private ReadOnly TotalRecordsLabel As New Label()
         Private ReadOnly TotalLogRecordsLabel As New Label()
         Private ReadOnly ListRecordsLabel As New Label()
-        Private ReadOnly G3fgMZ As New Label()
+        Private ReadOnly LibraryRecordsLabel As New Label()
 
         ' The writers' running state.
         Private IntCount As Integer
