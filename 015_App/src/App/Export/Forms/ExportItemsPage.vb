@@ -275,9 +275,9 @@ Namespace App.Export.Forms
                                             ' and "" give the list {"Title"}.
                                             For Each webfield As Pelvera.SharePoint.Remoting.SPField In webFieldCollection.Items
                                                 If Not webfield.IsHidden() Then
-                                                    Dim sss As String = webfield.Title()
-                                                    If Not String.IsNullOrEmpty(sss) AndAlso Not targetfiles.Contains(sss) Then
-                                                        targetfiles.Add(sss)
+                                                    Dim fieldTitle As String = webfield.Title()
+                                                    If Not String.IsNullOrEmpty(fieldTitle) AndAlso Not targetfiles.Contains(fieldTitle) Then
+                                                        targetfiles.Add(fieldTitle)
 
                                                     End If
                                                 End If
@@ -288,9 +288,9 @@ Namespace App.Export.Forms
                                             Dim targetfields As New List(Of String)
                                             For Each listfield As Pelvera.SharePoint.Remoting.SPField In listObject.FieldCollection.Items
                                                 If Not listfield.IsHidden() Then
-                                                    Dim sss As String = listfield.Title()
-                                                    If Not String.IsNullOrEmpty(sss) AndAlso Not targetfields.Contains(sss) Then
-                                                        targetfields.Add(sss)
+                                                    Dim fieldTitle As String = listfield.Title()
+                                                    If Not String.IsNullOrEmpty(fieldTitle) AndAlso Not targetfields.Contains(fieldTitle) Then
+                                                        targetfields.Add(fieldTitle)
 
                                                     End If
 
@@ -302,9 +302,9 @@ Namespace App.Export.Forms
                                             Dim fields As New List(Of String)
                                             For Each folderfield As Pelvera.SharePoint.Remoting.SPField In folderObject.FieldCollection.Items
                                                 If Not folderfield.IsHidden() Then
-                                                    Dim sss As String = folderfield.Title()
-                                                    If Not String.IsNullOrEmpty(sss) AndAlso Not fields.Contains(sss) Then
-                                                        fields.Add(sss)
+                                                    Dim fieldTitle As String = folderfield.Title()
+                                                    If Not String.IsNullOrEmpty(fieldTitle) AndAlso Not fields.Contains(fieldTitle) Then
+                                                        fields.Add(fieldTitle)
 
                                                     End If
 
