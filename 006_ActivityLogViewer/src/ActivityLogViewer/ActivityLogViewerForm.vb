@@ -356,7 +356,7 @@ Partial Public Class ActivityLogViewerForm
                     Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.Ў(), Resources2.afa(), ex.Message)
                 Finally
                     If Not session Is Nothing Then
-                        session.GUYpNZ().Dispose()
+                        session.SessionConnection().Dispose()
                         session = Nothing
                     End If
                 End Try
@@ -404,7 +404,7 @@ Partial Public Class ActivityLogViewerForm
             Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.Ў(), Resources2.afa(), ex.Message)
         Finally
             If Not session Is Nothing Then
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 session = Nothing
             End If
         End Try
@@ -497,7 +497,7 @@ Partial Public Class ActivityLogViewerForm
         Finally
             ' The session and table are released even when loading fails.
             If Not session Is Nothing Then
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 session = Nothing
             End If
             If Not table Is Nothing Then
@@ -572,7 +572,7 @@ Partial Public Class ActivityLogViewerForm
                 table = Nothing
             End If
             If Not session Is Nothing Then
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 session = Nothing
             End If
             _isDataLoaded = True

@@ -32,7 +32,7 @@ Namespace Core
         End Sub
 
         ''' <summary>The session's connection (GetConnection).</summary>
-        Public Function GUYpNZ() As IDisposable
+        Public Function SessionConnection() As IDisposable
             Return GetConnection()
         End Function
 
@@ -166,7 +166,7 @@ Namespace ActivityLogViewer
             Catch ex As Exception
                 Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ActivityLogViewerForm", Resources2.aap(), ex.Message)
             Finally
-                session.GUYpNZ().Dispose()
+                session.SessionConnection().Dispose()
                 If table IsNot Nothing Then table.Dispose()
             End Try
         End Sub
