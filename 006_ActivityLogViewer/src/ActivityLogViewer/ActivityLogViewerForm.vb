@@ -449,7 +449,7 @@ Partial Public Class ActivityLogViewerForm
             fromDate = Date.Today.AddDays(daysToShow * -1)
 
             session = New AppSession
-            table = session.Mr5LDZ()
+            table = session.ReadImportHistory()
             rows = table.Select(Resources2.alo() + Pelvera.Windows.Application.Text.StringFormat.Quotes(FormatDate(fromDate)), Resources2.agw())
 
             count = rows.Length
@@ -529,7 +529,7 @@ Partial Public Class ActivityLogViewerForm
             fromDate = Date.Today.AddDays(daysToShow * -1)
 
             session = New AppSession
-            table = session.Mr5LDZ()
+            table = session.ReadImportHistory()
             filter = Resources2.all() + Pelvera.Windows.Application.Text.StringFormat.Quotes(FormatDate(fromDate))
             rows = table.Select(filter, Resources2.agw())
 

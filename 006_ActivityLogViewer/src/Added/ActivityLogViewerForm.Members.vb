@@ -37,7 +37,7 @@ Namespace Core
         End Function
 
         ''' <summary>The import history (GetImportHistory).</summary>
-        Public Function Mr5LDZ() As DataTable
+        Public Function ReadImportHistory() As DataTable
             Return GetImportHistory()
         End Function
 
@@ -144,7 +144,7 @@ Namespace ActivityLogViewer
             Dim session As New AppSession
             Dim table As DataTable = Nothing
             Try
-                table = session.Mr5LDZ()
+                table = session.ReadImportHistory()
                 For Each gridRow As DataGridViewRow In gridRows
                     If gridRow.Tag Is Nothing Then Continue For
                     Dim taskNameValue As String = CStr(gridRow.Cells("TaskNameColumn").Value)
