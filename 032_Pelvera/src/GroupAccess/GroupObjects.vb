@@ -194,8 +194,8 @@ Namespace GroupAccess
                 Try
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.GetServiceUrl(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
-                    service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
-                    Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
+                    service.Credentials = Me.a_SP_Context.SiteConnection.Kvmqi
+                    Me.a_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
                     userNodes = service.GetUserCollectionFromGroup(groupLogin)
                     ' Created before the response is checked, so a Nothing response gives an empty
@@ -279,8 +279,8 @@ Namespace GroupAccess
                     Try
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                         service.Url = i.ServiceUrls.GetServiceUrl(Me.a_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
-                        service.Credentials = Me.a_SP_Context.oaEI1.Kvmqi
-                        Me.a_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
+                        service.Credentials = Me.a_SP_Context.SiteConnection.Kvmqi
+                        Me.a_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, Me.a_SP_Context.hzy)
 
                         roleNodes = service.GetRoleCollectionFromGroup(groupLogin)
                         ' Created only after the service call succeeds, so a failed call leaves
@@ -517,8 +517,8 @@ Namespace GroupAccess
                     Try
                         service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                         service.Url = i.ServiceUrls.GetServiceUrl(Me.b_SP_Context.hzy, i.ServiceUrls.ManagementType.UserGroup)
-                        service.Credentials = Me.b_SP_Context.oaEI1.Kvmqi
-                        Me.b_SP_Context.oaEI1.AssociateCredentialConfiguration(service, Me.b_SP_Context.hzy)
+                        service.Credentials = Me.b_SP_Context.SiteConnection.Kvmqi
+                        Me.b_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, Me.b_SP_Context.hzy)
 
                         roleNodes = service.GetRoleCollectionFromUser(userLogin)
 
@@ -535,7 +535,7 @@ Namespace GroupAccess
                                 ' RnC8G using the node's k.ij.duy() attribute. Other families
                                 ' build the role directly from the node.
                                 If Me.b_SP_Context.iaf.hzb = Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2003 Then
-                                    Dim recordInfo As i.RoleRecord = Me.b_SP_Context.oaEI1.hmc.RnC8G(Me.b_SP_Context.hzy, roleNode.Attributes(k.ij.duy()).Value, Me.b_SP_Context)
+                                    Dim recordInfo As i.RoleRecord = Me.b_SP_Context.SiteConnection.hmc.RnC8G(Me.b_SP_Context.hzy, roleNode.Attributes(k.ij.duy()).Value, Me.b_SP_Context)
                                     Dim recordRole As New RoleItem(Me.b_SP_Context, recordInfo)
                                     Me.n_RoleBindings.ajw(recordRole)
                                 Else
@@ -677,8 +677,8 @@ Namespace GroupAccess
                     End If
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.GetServiceUrl(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
-                    service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
-                    Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
+                    service.Credentials = Me.c_SP_Context.SiteConnection.Kvmqi
+                    Me.c_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, siteUrl)
 
                     Dim principal As Pelvera.SharePoint.Remoting.PeopleManagement.PrincipalInfo = Me.c_SP_Context.q7kwi(userLogin)
                     If Not principal Is Nothing Then
@@ -733,8 +733,8 @@ Namespace GroupAccess
                     End If
                     service = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
                     service.Url = i.ServiceUrls.GetServiceUrl(siteUrl, i.ServiceUrls.ManagementType.UserGroup)
-                    service.Credentials = Me.c_SP_Context.oaEI1.Kvmqi
-                    Me.c_SP_Context.oaEI1.AssociateCredentialConfiguration(service, siteUrl)
+                    service.Credentials = Me.c_SP_Context.SiteConnection.Kvmqi
+                    Me.c_SP_Context.SiteConnection.AssociateCredentialConfiguration(service, siteUrl)
 
                     ' A failing removal stops the loop. Roles already removed stay removed, and
                     ' the result is False. A Nothing response also lands in the catch and returns

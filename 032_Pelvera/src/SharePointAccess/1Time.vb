@@ -119,7 +119,7 @@ Public Class SessionFactory
         m_webApp = webApp
         ' The authentication mode is read once here, while Credentials is re-read on every access,
         ' so a later mode change on the site context is not seen by this factory.
-        m_authMode = m_webApp.oaEI1.dLYNCZ
+        m_authMode = m_webApp.SiteConnection.dLYNCZ
     End Sub
 
     ''' <summary>
@@ -127,7 +127,7 @@ Public Class SessionFactory
     ''' </summary>
     Public ReadOnly Property Credentials() As Net.ICredentials
         Get
-            Return m_webApp.oaEI1.Kvmqi
+            Return m_webApp.SiteConnection.Kvmqi
         End Get
     End Property
 
@@ -147,7 +147,7 @@ Public Class SessionFactory
     ''' An HttpWebRequest instance.
     ''' </param>
     Public Sub Authenticate(request As System.Net.HttpWebRequest)
-        Me.m_webApp.oaEI1.AssociateCredentialConfiguration(request)
+        Me.m_webApp.SiteConnection.AssociateCredentialConfiguration(request)
     End Sub
 
     ''' <summary>
@@ -157,7 +157,7 @@ Public Class SessionFactory
     ''' A SoapHttpClientProtocol instance.
     ''' </param>
     Public Sub Authenticate(request As SoapHttpClientProtocol)
-        Me.m_webApp.oaEI1.AssociateCredentialConfiguration(request)
+        Me.m_webApp.SiteConnection.AssociateCredentialConfiguration(request)
     End Sub
 
     ''' <summary>

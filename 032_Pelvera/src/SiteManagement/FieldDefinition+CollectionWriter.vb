@@ -54,7 +54,7 @@ Namespace SiteManagement
 
             Private Sub Initialize()
                 _context = _owner.OwnerList
-                _requestManager = If(_context Is Nothing, Nothing, _context.oaEI1)
+                _requestManager = If(_context Is Nothing, Nothing, _context.SiteConnection)
                 _pageNumber = 1
                 _itemsInPage = 1
                 ' Without a context, or when jkm is below 2, no output folder is set and no files

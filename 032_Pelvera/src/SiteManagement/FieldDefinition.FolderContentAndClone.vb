@@ -43,8 +43,8 @@ Namespace SiteManagement
 
                 ' Credentials are set before ApplySoapAuthentication runs, and both happen before
                 ' the request is sent.
-                listsService.Credentials = (ListContext.Context.oaEI1.Credentials)
-                ListContext.Context.oaEI1.ApplySoapAuthentication(listsService, ListContext.Context.SiteUrl)
+                listsService.Credentials = (ListContext.Context.SiteConnection.Credentials)
+                ListContext.Context.SiteConnection.ApplySoapAuthentication(listsService, ListContext.Context.SiteUrl)
                 Dim itemsNode As XmlNode = listsService.GetListItems(ListContext.ListId.ToString(), Nothing, xmlDQuery, xmlViewFields, queryValue, xmlQueryOptions, Nothing)
 
                 ' The returned node is parsed again into its own document so its rows can be
@@ -94,7 +94,7 @@ Namespace SiteManagement
             Dim objectKey As String
             Try
                 If (Site.Version.jkm >= 2) Then
-                    Dim currentWeb As SharePointWeb = oaEI1.ModernCollector.tj(Site.SiteUrl)
+                    Dim currentWeb As SharePointWeb = SiteConnection.ModernCollector.tj(Site.SiteUrl)
                     If (currentWeb Is Nothing) Then
                         Return String.Empty
                     End If

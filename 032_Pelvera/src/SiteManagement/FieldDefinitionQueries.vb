@@ -79,8 +79,8 @@ Namespace SiteManagement
 
                     listService = New Lists()
                     listService.Url = String.Concat(ListContext.Context.jlo, MessageStrings.ή())
-                    listService.Credentials = ListContext.Context.oaEI1.Kvmqi
-                    ListContext.Context.oaEI1.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
+                    listService.Credentials = ListContext.Context.SiteConnection.Kvmqi
+                    ListContext.Context.SiteConnection.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
 
                     resultNode = listService.GetListItems(FieldGuidText, Nothing, queryNode, viewFieldsNode, MessageStrings.jwe(), queryOptionsNode, Nothing)
                     ' The result is reloaded into its own document so the data element can be
@@ -110,7 +110,7 @@ Namespace SiteManagement
                         queryText = String.Concat(MessageStrings.hqk(), InternalFieldName, MessageStrings.hgl(), encodedValue, MessageStrings.ggn())
                     End If
 
-                    itemId = Site.oaEI1.iwu.ug(Site, FieldGuidText, queryText)
+                    itemId = Site.SiteConnection.iwu.ug(Site, FieldGuidText, queryText)
                 End If
 
             Catch ex As SoapException
@@ -350,8 +350,8 @@ Namespace SiteManagement
 
                         listService = New Lists()
                         listService.Url = String.Concat(ListContext.Context.jlo, MessageStrings.ή())
-                        listService.Credentials = ListContext.Context.oaEI1.Kvmqi
-                        ListContext.Context.oaEI1.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
+                        listService.Credentials = ListContext.Context.SiteConnection.Kvmqi
+                        ListContext.Context.SiteConnection.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
 
                         resultNode = listService.GetListItems(ListContext.ListId.ToString(), Nothing, queryNode, viewFieldsNode, MessageStrings.gkq(), queryOptionsNode, Nothing)
                         responseDoc.LoadXml(String.Concat(MessageStrings.hfw(), resultNode.OuterXml))
@@ -494,8 +494,8 @@ Namespace SiteManagement
 
                     listService = New Lists()
                     listService.Url = String.Concat(ListContext.Context.jlo, MessageStrings.ή())
-                    listService.Credentials = ListContext.Context.oaEI1.Kvmqi
-                    ListContext.Context.oaEI1.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
+                    listService.Credentials = ListContext.Context.SiteConnection.Kvmqi
+                    ListContext.Context.SiteConnection.AssociateCredentialConfiguration(listService, ListContext.Context.jlo)
 
                     resultNode = listService.GetListItems(ListContext.ListId.ToString(), Nothing, queryNode, viewFieldsNode, MessageStrings.jwe(), queryOptionsNode, Nothing)
                     responseDoc.LoadXml(String.Concat(MessageStrings.hfw(), resultNode.OuterXml))

@@ -149,9 +149,9 @@ Namespace SiteManagement
                                         ' source and target lookups may go through different
                                         ' collectors.
                                         If sourceWeb.Version.jkm <= 1 Then
-                                            Src_obj = sourceWeb.oaEI1.LegacyCollector.ConnectWeb(linkUrl, Nothing, False)
+                                            Src_obj = sourceWeb.SiteConnection.LegacyCollector.ConnectWeb(linkUrl, Nothing, False)
                                         Else
-                                            Src_obj = sourceWeb.oaEI1.ModernCollector.ConnectWeb(linkUrl, Nothing)
+                                            Src_obj = sourceWeb.SiteConnection.ModernCollector.ConnectWeb(linkUrl, Nothing)
                                         End If
 
                                         If Not Src_obj Is Nothing Then
@@ -178,9 +178,9 @@ Namespace SiteManagement
                                                 Dim Dest_obj As SharePointWeb
 
                                                 If targetWeb.Version.jkm <= 1 Then
-                                                    Dest_obj = targetWeb.oaEI1.LegacyCollector.ConnectWeb(temppath1, Nothing, False)
+                                                    Dest_obj = targetWeb.SiteConnection.LegacyCollector.ConnectWeb(temppath1, Nothing, False)
                                                 Else
-                                                    Dest_obj = targetWeb.oaEI1.ModernCollector.ConnectWeb(temppath1, Nothing)
+                                                    Dest_obj = targetWeb.SiteConnection.ModernCollector.ConnectWeb(temppath1, Nothing)
                                                 End If
 
                                                 If Not Dest_obj Is Nothing Then
@@ -200,7 +200,7 @@ Namespace SiteManagement
                                         ' that web is the source web itself, the target list is
                                         ' looked up on targetWeb. Otherwise the subweb is first
                                         ' mapped by swapping the resolved URL prefix.
-                                        Dim srcWeb As SharePointWeb = sourceWeb.oaEI1.FetchSiteData(linkUrl, "", Nothing)
+                                        Dim srcWeb As SharePointWeb = sourceWeb.SiteConnection.FetchSiteData(linkUrl, "", Nothing)
                                         Dim Src_folder As ListDefinition = srcWeb.FindListDefinition(linkUrl)
                                         If Not Src_folder Is Nothing Then
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.gyi(), ResourceStrings.hiy(), ResourceStrings.ªψ(), Src_folder.RootUrl)
@@ -222,7 +222,7 @@ Namespace SiteManagement
                                             Else
 
                                                 Dim temppath1 As String = linkUrl.Replace(sourceWeb.ResolvedUrl, targetWeb.ResolvedUrl)
-                                                Dim destWeb As SharePointWeb = targetWeb.oaEI1.FetchSiteData(temppath1, "", Nothing)
+                                                Dim destWeb As SharePointWeb = targetWeb.SiteConnection.FetchSiteData(temppath1, "", Nothing)
 
                                                 If destWeb IsNot Nothing Then
                                                     Dim Dest_true_folder As ListDefinition = destWeb.GetSiteCollectionByName(Src_folder.ListTitle)
@@ -283,7 +283,7 @@ Namespace SiteManagement
 
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.gyi(), ResourceStrings.hiy(), ResourceStrings.hbo(), path)
 
-                            Dim srcWeb As SharePointWeb = sourceWeb.oaEI1.FetchSiteData(path, "", Nothing)
+                            Dim srcWeb As SharePointWeb = sourceWeb.SiteConnection.FetchSiteData(path, "", Nothing)
                             Dim Src_folder As ListDefinition = srcWeb.FindListDefinition(path)
 
                             If (Src_folder IsNot Nothing) Then
@@ -313,7 +313,7 @@ Namespace SiteManagement
                                 Else
 
                                     Dim temppath As String = path.Replace(sourceWeb.ResolvedUrl, targetWeb.ResolvedUrl)
-                                    Dim destWeb As SharePointWeb = targetWeb.oaEI1.FetchSiteData(temppath, "", Nothing)
+                                    Dim destWeb As SharePointWeb = targetWeb.SiteConnection.FetchSiteData(temppath, "", Nothing)
 
 
                                     If destWeb IsNot Nothing Then
@@ -358,7 +358,7 @@ Namespace SiteManagement
                                     ' The subweb is located through ResolvedUrl, but the written
                                     ' value swaps srcWeb.SiteUrl for destWeb.SiteUrl.
                                     Dim temppath As String = path.Replace(sourceWeb.ResolvedUrl, targetWeb.ResolvedUrl)
-                                    Dim destWeb As SharePointWeb = targetWeb.oaEI1.FetchSiteData(temppath, "", Nothing)
+                                    Dim destWeb As SharePointWeb = targetWeb.SiteConnection.FetchSiteData(temppath, "", Nothing)
 
 
                                     If destWeb IsNot Nothing Then

@@ -179,7 +179,7 @@ Namespace SiteManagement
                 ' This loads the permissions by name on first read and caches them. Items built
                 ' from a RoleDefinition arrive with the permissions set, so they skip the lookup.
                 If _basePermissions Is Nothing Then
-                    Dim definition As RoleDefinition = _context.oaEI1.iwu.jeh69Z(_context, Me._name)
+                    Dim definition As RoleDefinition = _context.SiteConnection.iwu.jeh69Z(_context, Me._name)
                     _basePermissions = definition.BasePermissions
                 End If
                 Return _basePermissions
@@ -233,7 +233,7 @@ Namespace SiteManagement
                         ' Group members arrive through RoleDefinitionCollector.OnCollect, which
                         ' routes each one into AddMember.
                         collector = New RoleDefinitionCollector(_context.SiteUrl, _context, Me)
-                        Me.Context.oaEI1.xj(RequestManagement.RequestType.CollectMember, collector, True, "")
+                        Me.Context.SiteConnection.xj(RequestManagement.RequestType.CollectMember, collector, True, "")
 
                     End If
 
@@ -387,10 +387,10 @@ Namespace SiteManagement
             If wdobj IsNot Nothing Then
 
                 Try
-                    collector = Me.Context.oaEI1.iwv
+                    collector = Me.Context.SiteConnection.iwv
                     ' This resolves the URL through SiteUrlResolver, while the update methods use
                     ' ResolvedUrl.
-                    siteUrl = SiteUrlResolver.GetSiteUrl(Me.Context.SiteUrl, Me.Context.oaEI1)
+                    siteUrl = SiteUrlResolver.GetSiteUrl(Me.Context.SiteUrl, Me.Context.SiteConnection)
                     collector.RemoveRoleDefinition(siteUrl, wdobj.Name)
                     removed = True
 
@@ -439,7 +439,7 @@ Namespace SiteManagement
                 Dim collector As ListCollector
                 Dim siteUrl As String = String.Empty
                 msg = String.Empty
-                collector = Me.Context.oaEI1.iwv
+                collector = Me.Context.SiteConnection.iwv
                 siteUrl = Me.Context.ResolvedUrl
                 ' This sends BasePermission, not BasePermissions, so items built from a
                 ' RoleDefinition send EmptyMask.
@@ -459,7 +459,7 @@ Namespace SiteManagement
                 Dim collector As ListCollector
                 Dim siteUrl As String = String.Empty
                 msg = String.Empty
-                collector = Me.Context.oaEI1.iwv
+                collector = Me.Context.SiteConnection.iwv
                 siteUrl = Me.Context.ResolvedUrl
                 collector.EnsureRoleDefinition(siteUrl, rdname, rddesc, rdpvmk)
             Catch ex As Exception
@@ -471,7 +471,7 @@ Namespace SiteManagement
 
         Public Sub DeleteRole(ByVal rdobj As RoleDefinitionItem, ByRef msg As String)
 
-            Context.oaEI1.iwu.ul(Context, rdobj, msg)
+            Context.SiteConnection.iwu.ul(Context, rdobj, msg)
 
         End Sub
 
@@ -487,7 +487,7 @@ Namespace SiteManagement
                 siteUrl = String.Empty
 
                 msg = String.Empty
-                collector = Me.Context.oaEI1.iwv
+                collector = Me.Context.SiteConnection.iwv
                 siteUrl = Me.Context.ResolvedUrl
                 ' The old name is passed twice, followed by the new name and mask. msg stays empty
                 ' on success.
@@ -501,7 +501,7 @@ Namespace SiteManagement
         End Sub
 
         Public Sub ApplyRole(ByVal role As RoleDefinitionItem, ByRef msg As String)
-            Context.oaEI1.iwu.suDFqZ(Context, role, msg)
+            Context.SiteConnection.iwu.suDFqZ(Context, role, msg)
         End Sub
 
         ''' <summary>

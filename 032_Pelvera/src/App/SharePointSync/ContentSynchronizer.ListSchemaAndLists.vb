@@ -15,7 +15,7 @@ Partial Public Class ContentSynchronizer
 
         Try
 
-            Using context As ClientContext = site.oaEI1.yv(site.SiteUrl)
+            Using context As ClientContext = site.SiteConnection.yv(site.SiteUrl)
 
 
                 Dim rootWeb As Microsoft.SharePoint.Client.Web = context.Web
@@ -153,7 +153,7 @@ Partial Public Class ContentSynchronizer
 
         Dim titleChanged As Boolean = False
 
-        Using context As ClientContext = site.oaEI1.yv(site.SiteUrl)
+        Using context As ClientContext = site.SiteConnection.yv(site.SiteUrl)
 
 
             Dim rootWeb As Microsoft.SharePoint.Client.Web = context.Web
@@ -381,7 +381,7 @@ Partial Public Class ContentSynchronizer
     ''' </summary>
     Public Sub EnableFolderCreationForList(ByVal listDefinition As SiteManagement.ListDefinition, ByVal site As SiteManagement.SharePointWeb)
 
-        Using context As ClientContext = site.oaEI1.yv(site.SiteUrl)
+        Using context As ClientContext = site.SiteConnection.yv(site.SiteUrl)
 
 
             Dim rootWeb As Microsoft.SharePoint.Client.Web = context.Web
@@ -421,7 +421,7 @@ Partial Public Class ContentSynchronizer
 
         Dim deleted As Boolean = False
 
-        Using context As ClientContext = site.oaEI1.yv(site.SiteUrl)
+        Using context As ClientContext = site.SiteConnection.yv(site.SiteUrl)
 
             Try
                 Dim spList As Microsoft.SharePoint.Client.List = context.Web.Lists.GetByTitle(listTitle)

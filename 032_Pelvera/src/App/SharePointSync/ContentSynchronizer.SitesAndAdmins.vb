@@ -219,7 +219,7 @@ Partial Public Class ContentSynchronizer
     Friend Function GetSiteUrl(ByVal site As SharePointWeb) As Object
         Dim result As Object = Nothing
         Try
-            Using ctx = site.oaEI1.GetClientContext(site.SiteUrl)
+            Using ctx = site.SiteConnection.GetClientContext(site.SiteUrl)
                 ctx.Load(ctx.Site, Function(o) o.Url)
                 ctx.ExecuteQuery()
                 Return Nothing
@@ -233,7 +233,7 @@ Partial Public Class ContentSynchronizer
         Dim siteInfo As UsageInfo
         Dim usage As Site
         Try
-            Using ctx = site.oaEI1.GetClientContext(site.SiteUrl)
+            Using ctx = site.SiteConnection.GetClientContext(site.SiteUrl)
                 usage = ctx.Site
                 ' Only the Usage property is requested. Nothing is returned on any failure.
                 ctx.Load(ctx.Site, Function(o) o.Usage)

@@ -16,7 +16,7 @@ Partial Public Class ContentSynchronizer
         Dim output As String = ""
         Dim spContext As Object = Nothing
         Try
-            spContext = odata.oaEI1.yv(odata.SiteUrl)
+            spContext = odata.SiteConnection.yv(odata.SiteUrl)
             Dim ocList As List = spContext.Web.Lists.GetById(listId)
             spContext.Load(ocList)
             spContext.ExecuteQuery()
@@ -64,7 +64,7 @@ Partial Public Class ContentSynchronizer
     End Function
 
     Friend Function AddFieldToContentType(ByVal listInfo As ListDefinition, ByVal NameOfTheField As String, ByVal contentTypeId As String)
-        Using spContext = listInfo.Context.oaEI1.yv(listInfo.Context.SiteUrl)
+        Using spContext = listInfo.Context.SiteConnection.yv(listInfo.Context.SiteUrl)
             Dim lists As ListCollection = spContext.Web.Lists
             spContext.Load(spContext.Web.ContentTypes)
             spContext.Load(spContext.Web.AvailableFields)
@@ -118,7 +118,7 @@ Partial Public Class ContentSynchronizer
 
     Friend Function CreateGroup(ByVal targetWeb As SharePointWeb, ByVal securityGroup As SecurityGroup2, ByVal breakRoleInheritance As Boolean, ByVal members As List(Of NameValuePair), ByRef errMsg As String) As Boolean
         Dim result As Boolean = False
-        Using spContext = targetWeb.oaEI1.yv(targetWeb.SiteUrl)
+        Using spContext = targetWeb.SiteConnection.yv(targetWeb.SiteUrl)
             Try
                 Dim groupCreationInfo As GroupCreationInformation = New GroupCreationInformation()
                 groupCreationInfo.Description = securityGroup.Email
@@ -201,7 +201,7 @@ Partial Public Class ContentSynchronizer
 
 
     Friend Function GetFirstListItemId(ByVal targetWeb As SharePointWeb, ByVal listId As String, ByVal filterValue As String) As String
-        Using spContext = targetWeb.oaEI1.yv(targetWeb.SiteUrl)
+        Using spContext = targetWeb.SiteConnection.yv(targetWeb.SiteUrl)
             ' This value is returned when no item matches.
             Dim ItemID = SharePointDefinition.ResourceStrings.eds()
             Dim ocWeb As Web = spContext.Web
@@ -225,7 +225,7 @@ Partial Public Class ContentSynchronizer
     End Function
 
     Friend Function FindListItemFieldValue(ByVal filterValue As String, ByVal targetWeb As SharePointWeb, ByVal listId As String, ByVal strFieldName As String) As String
-        Using spContext = targetWeb.oaEI1.yv(targetWeb.SiteUrl)
+        Using spContext = targetWeb.SiteConnection.yv(targetWeb.SiteUrl)
             Dim fieldValue As String = String.Empty
             ' get the list and view data which is specified.
             Dim ocWeb As Web = spContext.Web
@@ -264,7 +264,7 @@ Partial Public Class ContentSynchronizer
 
         ' An empty input returns an empty array without opening a context.
         If lstWrapper.Count > 0 Then
-            Using spContext = targetWeb.oaEI1.yv(targetWeb.SiteUrl)
+            Using spContext = targetWeb.SiteConnection.yv(targetWeb.SiteUrl)
 
                 Dim spWeb As Web = spContext.Web
                 Dim clent As List = Nothing
@@ -356,7 +356,7 @@ Partial Public Class ContentSynchronizer
 
     Friend Function GetFieldSchemaXml(ByVal targetWeb As SharePointWeb) As XmlNode
         Try
-            Using spContext = targetWeb.oaEI1.yv(targetWeb.SiteUrl)
+            Using spContext = targetWeb.SiteConnection.yv(targetWeb.SiteUrl)
                 Dim oWeb As Web = spContext.Web
                 spContext.Load(oWeb)
                 ' Only SchemaXml is requested for AvailableFields, so other field properties stay

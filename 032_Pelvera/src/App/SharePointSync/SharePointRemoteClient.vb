@@ -49,7 +49,7 @@ Namespace App.SharePointSync
                     proxy = New RemoteWebClient
                     wcomponent = String.Empty
                     proxy.Credentials = _connection.Credentials
-                    proxy.oaEI1 = _connection
+                    proxy.SiteConnection = _connection
 
                     ' The sites header is reloaded only when it is missing or the session has
                     ' expired. The URL is passed without trailing slashes.
@@ -80,7 +80,7 @@ Namespace App.SharePointSync
                 Dim sElement As String = String.Empty
                 Try
                     proxy.Credentials = _connection.Credentials
-                    proxy.oaEI1 = _connection
+                    proxy.SiteConnection = _connection
 
                     If String.IsNullOrEmpty(_connection.SitesXml) OrElse _connection.IsSessionExpired Then
                         _connection.LoadSitesXml(listName.TrimEnd("/"c))
@@ -404,7 +404,7 @@ Namespace App.SharePointSync
                     End If
 
                     wcomponent = _connection.SitesXml
-                    proxy.oaEI1 = _connection
+                    proxy.SiteConnection = _connection
                     proxy.Headers(SharePointDefinition.ResourceStrings.ite()) = wcomponent
 
                     proxy.BaseAddress = webTitleUrl
@@ -450,7 +450,7 @@ Namespace App.SharePointSync
                                 ' This hook runs after the first piece and again in Finally. On a
                                 ' successful upload it therefore runs twice.
                                 If currentObjectType Then
-                                    resource.T6gC8Z.oaEI1.ModernCollector.sz(resource.T6gC8Z, resource.EHXAcZ)
+                                    resource.T6gC8Z.SiteConnection.ModernCollector.sz(resource.T6gC8Z, resource.EHXAcZ)
                                 End If
                             ElseIf iTotalReadLen = totalFileSize Then
 
@@ -466,7 +466,7 @@ Namespace App.SharePointSync
                                 End If
 
                                 wcomponent = _connection.SitesXml
-                                proxy.oaEI1 = _connection
+                                proxy.SiteConnection = _connection
 
                                 proxy.Headers(SharePointDefinition.ResourceStrings.ite()) = wcomponent
                                 proxy.UploadData(strurl, lastChunk)
@@ -479,7 +479,7 @@ Namespace App.SharePointSync
                                 End If
 
                                 wcomponent = _connection.SitesXml
-                                proxy.oaEI1 = _connection
+                                proxy.SiteConnection = _connection
                                 proxy.Headers(SharePointDefinition.ResourceStrings.ite()) = wcomponent
                                 Dim midChunk(iRecordCount - 1) As Byte
                                 Array.Copy(byteBuffer, midChunk, iRecordCount)
@@ -505,7 +505,7 @@ Namespace App.SharePointSync
                 sFailureDetail = Ex.Message
             Finally
                 If currentObjectType Then
-                    resource.T6gC8Z.oaEI1.ModernCollector.sz(resource.T6gC8Z, resource.EHXAcZ)
+                    resource.T6gC8Z.SiteConnection.ModernCollector.sz(resource.T6gC8Z, resource.EHXAcZ)
                 End If
             End Try
 
