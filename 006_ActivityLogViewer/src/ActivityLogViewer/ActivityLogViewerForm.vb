@@ -666,11 +666,11 @@ Partial Public Class ActivityLogViewerForm
         ' Invoke waits until the update finishes on the UI thread, and the Return keeps the update
         ' from running twice.
         If (Me.InvokeRequired = True) Then
-            Me.Invoke(New InvokeCallback(AddressOf DZK9n))
+            Me.Invoke(New InvokeCallback(AddressOf UpdateCommandsAndCount))
             Return
         End If
 
-        DZK9n()
+        UpdateCommandsAndCount()
     End Sub
 
     Private Function ValidateDays() As Boolean

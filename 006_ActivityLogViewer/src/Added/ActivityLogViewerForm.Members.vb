@@ -172,7 +172,7 @@ Namespace ActivityLogViewer
         End Sub
 
         ''' <summary>Enables the commands for the rows listed and selected, and shows the count in the status line.</summary>
-        Private Sub DZK9n()
+        Private Sub UpdateCommandsAndCount()
             Dim hasRows As Boolean = LogGrid.Rows.Count > 0 AndAlso LogGrid.Rows(0).Tag IsNot Nothing
             Dim hasSelection As Boolean = hasRows AndAlso LogGrid.SelectedRows.Count > 0
             SearchButton.Enabled = DaysTextBox.Text.Trim() <> ""
