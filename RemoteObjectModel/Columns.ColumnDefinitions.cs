@@ -4,7 +4,7 @@
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A column of a remote list as the exporter's filters read it.</summary>
     public class ColumnDefinition : RemoteListField

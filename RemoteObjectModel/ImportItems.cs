@@ -3,7 +3,7 @@
 // (CallbackContracts.DocumentItem) is a folder (ContentItem) or a file (ContentFile) of a remote list
 // (SiteList), over 032's SharePoint object model like the rest of this model.
 using Pelvera.SharePoint.Remoting;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace CallbackContracts
 {
@@ -31,7 +31,7 @@ namespace CallbackContracts
     }
 }
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A folder of a remote list.</summary>
     public class ContentItem : CallbackContracts.DocumentItem

@@ -2,7 +2,7 @@
 // DocumentImport's ImportTask, App.Importing's SyncRequest, BdcFields) names and the first commit does not hold.
 using System;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>The folder of a list that a folder request collects (its url, web and list).</summary>
     public class DocumentSource

@@ -4,7 +4,7 @@
 // the class itself. Two wrappers of the same 032 field are the same field (the cache's tables find it by either).
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class RemoteListField
     {

@@ -1,7 +1,7 @@
 // The remote list and field under two more names that the other version's importer (part 010: App.Importing's
 // MappingSet) reads them by, missing from the first commit: whether a field must hold a value, and the internal name
 // of a list's field found by its name.
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class SiteList
     {

@@ -3,7 +3,7 @@
 // list where this class is taken. Missing from the first commit; a conversion can only stand in the class itself.
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class SiteList
     {

@@ -36,7 +36,7 @@ namespace Pelvera.DocKIT.AllList.Updating
     }
 }
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class RemoteListField
     {

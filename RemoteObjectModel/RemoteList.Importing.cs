@@ -1,7 +1,7 @@
 // The remote list and its fields under the names the other version's importer (part 010: App.Importing's MappingSet
 // and the DocumentExporter halves) reads them by, where 032's list and field hold the value. Missing from the first
 // commit.
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class SiteList
     {

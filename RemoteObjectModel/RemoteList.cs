@@ -8,7 +8,7 @@ using System.Collections.Generic;
 using System.Collections.Specialized;
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A SharePoint list as the engines see it.</summary>
     public partial class SiteList : IDisposable

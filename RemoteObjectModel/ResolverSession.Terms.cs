@@ -7,7 +7,7 @@ using System.Collections.Generic;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.Taxonomy;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class ResolverSession
     {

@@ -36,7 +36,7 @@ namespace ListExporter.Tests
             siteUrl = siteUrl ?? site.SiteUrl;
             var exporter = new ListExport.ListExporter(siteUrl, siteUrl, list.ID.ToString(), credentials, SPAuthenticationMode.Windows, false, false, "");
             Set(exporter, "_taskoptions", settings);
-            Set(exporter, "currentList", new __n9571a7e38acef1757c493517.ExportContext(list));
+            Set(exporter, "currentList", new RemoteSiteModel.ExportContext(list));
             // The host's progress window listens to the engine's events.
             var events = (App.Core.EventPublisher)typeof(ListExport.ListExporter).GetField("TaskRunnerEventSource", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(exporter);
             events.MessageReceived += (sender, e) => { };
@@ -113,7 +113,7 @@ namespace ListExporter.Tests
                 EvalRestrictor.MaximumAllowedFilesCount = 0;
 
                 typeof(ListExport.ListExporter).GetMethod("ExportListNode", BindingFlags.Instance | BindingFlags.NonPublic)
-                    .Invoke(exporter, new object[] { new __n9571a7e38acef1757c493517.ListNode(parent), output, "", "", "" });
+                    .Invoke(exporter, new object[] { new RemoteSiteModel.ListNode(parent), output, "", "", "" });
             }
             finally
             {
@@ -143,8 +143,8 @@ namespace ListExporter.Tests
             exporter.PrepareOutputFolders();
             exporter.EnsureTemplateLoaded();
 
-            typeof(ListExport.ListExporter).GetMethod("ExportMetadata", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(__n9571a7e38acef1757c493517.ExportContext), typeof(Guid), typeof(string) }, null)
-                .Invoke(exporter, new object[] { new __n9571a7e38acef1757c493517.ExportContext(library), Guid.Empty, "" });
+            typeof(ListExport.ListExporter).GetMethod("ExportMetadata", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(RemoteSiteModel.ExportContext), typeof(Guid), typeof(string) }, null)
+                .Invoke(exporter, new object[] { new RemoteSiteModel.ExportContext(library), Guid.Empty, "" });
             // The run's closing step closes the metadata file.
             exporter.__n62b29913badc1e235d352426();
 
@@ -224,7 +224,7 @@ namespace ListExporter.Tests
             Set(exporter, "isReady", true);
 
             // The first item row opens the metadata file (ExportMetadata) and writes its header.
-            exporter.ExportItem(output, document.Name, 1, new __n9571a7e38acef1757c493517.DocumentRecord(document), Guid.Empty, "");
+            exporter.ExportItem(output, document.Name, 1, new RemoteSiteModel.DocumentRecord(document), Guid.Empty, "");
             exporter.__n62b29913badc1e235d352426();
             return File.ReadAllLines(Assert.Single(Directory.GetFiles(output, "*.csv")));
         }
@@ -245,8 +245,8 @@ namespace ListExporter.Tests
             exporter.PrepareOutputFolders();
             Set(exporter, "isReady", true);
 
-            var record = new __n9571a7e38acef1757c493517.DocumentRecord(document);
-            __n9571a7e38acef1757c493517.ExportFileVersion version = Assert.Single(record.GetVersions());
+            var record = new RemoteSiteModel.DocumentRecord(document);
+            RemoteSiteModel.ExportFileVersion version = Assert.Single(record.GetVersions());
             object versionLabel = version.GetFieldValues()["_UIVersionString"];
 
             // The list walk hands each document of the library to ExportItem (which disposes it).

@@ -4,7 +4,7 @@ using System.IO;
 using System.Linq;
 using System.Xml.Linq;
 using ListExport;
-using ColumnDefinition = __n9571a7e38acef1757c493517.ColumnDefinition;
+using ColumnDefinition = RemoteSiteModel.ColumnDefinition;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SPListX.Exporting.Model;
 using Xunit;
@@ -44,7 +44,7 @@ namespace ListExporter.Tests
             string fileUrl = "";
             SPWeb web = site.CreateManager().Connect(site.SiteUrl, ref fileUrl, null);
             SPList list = web.Lists[StandInSite.ListTitle];
-            return new __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b(list.Fields)
+            return new RemoteSiteModel.__n456d25e4a4fa10c95adecd8b(list.Fields)
                 .Where(c => c.GetFieldName() == "Title" || c.GetFieldName() == "DueDate").ToList();
         }
 
@@ -96,7 +96,7 @@ namespace ListExporter.Tests
         {
             string fileUrl = "";
             SPWeb web = site.CreateManager().Connect(site.SiteUrl, ref fileUrl, null);
-            var context = new __n9571a7e38acef1757c493517.ExportContext(web.Lists[StandInSite.ListTitle]);
+            var context = new RemoteSiteModel.ExportContext(web.Lists[StandInSite.ListTitle]);
             var names = new List<string> { "DueDate", "NoSuchColumn" }.AsReadOnly();
 
             using (var selector = new MetadataColumnSelector(context, names, MetadataOptions.ExportMetadataColumnsOptions.ExportSelected, false))

@@ -13,7 +13,7 @@ using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.ProcessManagement;
 using Xunit;
-using IXPlicaList = __n9571a7e38acef1757c493517.SiteList;
+using IXPlicaList = RemoteSiteModel.SiteList;
 
 namespace Migrator.Tests
 {

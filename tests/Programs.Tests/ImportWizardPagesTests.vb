@@ -31,7 +31,7 @@ Public Class ImportWizardPagesTests
 
         Public Property Tasksettings As ImportModel.ContentSource Implements ImportModel.ITaskSettingsReceiver.Tasksettings
 
-        Public Property Web As Global.__n9571a7e38acef1757c493517.SiteDataResult Implements ActivityExport.IImportView.Web
+        Public Property Web As Global.RemoteSiteModel.SiteDataResult Implements ActivityExport.IImportView.Web
     End Class
 
     Public Sub New()

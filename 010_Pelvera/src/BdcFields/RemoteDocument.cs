@@ -8,10 +8,10 @@ using System.Web.Services.Protocols;
 using System.Net.Sockets;
 using System.Xml.Schema;
 using System.Threading;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Logging;
 using Resources;
-using TermRecord = __n9571a7e38acef1757c493517.ResolverSession.TermServiceClient.TermRecord;
+using TermRecord = RemoteSiteModel.ResolverSession.TermServiceClient.TermRecord;
 
 namespace BdcFields
 {

@@ -17,8 +17,8 @@ using FieldNameEncoder = ListValueSplitter.FieldNameEncoder;
 using CsvFormatter = ListValueSplitter.CsvFormatter;
 using FieldResolution = d.ColumnMapper.FieldResolution;
 using LookupEntry = d.ColumnMapper.LookupEntry;
-using InvalidTermPathException = __n9571a7e38acef1757c493517.InvalidTermPathException;
-using TermRecord = __n9571a7e38acef1757c493517.ResolverSession.TermServiceClient.TermRecord;
+using InvalidTermPathException = RemoteSiteModel.InvalidTermPathException;
+using TermRecord = RemoteSiteModel.ResolverSession.TermServiceClient.TermRecord;
 
 namespace BdcFields
 {

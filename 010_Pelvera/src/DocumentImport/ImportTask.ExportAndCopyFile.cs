@@ -14,7 +14,7 @@ using App.IO;
 using App.Models;
 using TaskModels;
 using ExportContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Messages = Resources.Messages;
 
 namespace DocumentImport

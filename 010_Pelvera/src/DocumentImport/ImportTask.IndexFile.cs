@@ -16,7 +16,7 @@ namespace DocumentImport
         /// Each check that skips the file writes an activity record and logs the file's size, then
         /// returns false. Any exception that escapes is logged, and the method then returns false.
         /// </summary>
-        private bool IndexFile(__n9571a7e38acef1757c493517.FileItem fileItem, string filePath, string folderPath, int entryId)
+        private bool IndexFile(RemoteSiteModel.FileItem fileItem, string filePath, string folderPath, int entryId)
         {
             var result = false;
             var path = filePath;
@@ -26,7 +26,7 @@ namespace DocumentImport
             var proceed = true;
             var record = null as ActivityRecord;
             var row = null as DataRow;
-            var item = null as __n9571a7e38acef1757c493517.FileItem;
+            var item = null as RemoteSiteModel.FileItem;
             try
             {
                 item = fileItem;

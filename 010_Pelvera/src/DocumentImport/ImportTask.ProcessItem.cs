@@ -1,6 +1,6 @@
 using App.IO;
 using Resources;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -455,11 +455,11 @@ namespace DocumentImport
         /// present. OutputPath must already be set, or ToString throws, which is then caught and
         /// logged.
         /// </summary>
-        private void ReplaceDateTokens(__n9571a7e38acef1757c493517.FileItem item, string objectGUID)
+        private void ReplaceDateTokens(RemoteSiteModel.FileItem item, string objectGUID)
         {
             DateTime dtVal = System.DateTime.Now;
             DateTime curDt = System.DateTime.Now;
-            __n9571a7e38acef1757c493517.FileItem fileItem = item;
+            RemoteSiteModel.FileItem fileItem = item;
             string currentObject = objectGUID;
             try
             {
@@ -597,11 +597,11 @@ namespace DocumentImport
         /// An overload for DocumentSource that works like the FileItem version but targets altTable
         /// and starts from ArchivePath.
         /// </summary>
-        private void ReplaceDateTokens(__n9571a7e38acef1757c493517.DocumentSource item, string objectGUID)
+        private void ReplaceDateTokens(RemoteSiteModel.DocumentSource item, string objectGUID)
         {
             DateTime dtVal = System.DateTime.Now;
             DateTime curDt = System.DateTime.Now;
-            __n9571a7e38acef1757c493517.DocumentSource source = item;
+            RemoteSiteModel.DocumentSource source = item;
             string currentObject = objectGUID;
             try
             {

@@ -9,7 +9,7 @@ using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 using Pelvera.Windows.Application.Usage;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace DocumentImport
 {

@@ -5,7 +5,7 @@ namespace DocumentImport
 	using Pelvera.Dockit.Importing.UserGroupManagement;
 	using Pelvera.SharePoint.Remoting.RequestManagement;
 	using Pelvera.Windows.Application.Logging;
-	using __n9571a7e38acef1757c493517;
+	using RemoteSiteModel;
 	using ExportContracts;
 	using Microsoft.SharePoint.Client;
 	using System;

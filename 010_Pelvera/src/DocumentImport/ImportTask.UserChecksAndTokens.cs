@@ -7,7 +7,7 @@ using App.IO;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using sl = Pelvera.Dockit.Importing.DocKITListManagement12;
 
 namespace DocumentImport

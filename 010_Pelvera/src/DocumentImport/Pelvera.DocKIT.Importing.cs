@@ -159,7 +159,7 @@ namespace DocumentImport
 		{
 			internal FolderUploadRequest(
 				ImportTask task,
-				__n9571a7e38acef1757c493517.DocumentSource info,
+				RemoteSiteModel.DocumentSource info,
 				double absoluteIndex,
 				Dictionary<string, object> builtInColumnValues,
 				FolderOption option)
@@ -179,7 +179,7 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950();
+				this.viewQuery = new RemoteSiteModel.__n0d77f28bb91e25be3b67b950();
 				// The query text depends on the server's version family. SPVO365 servers get the
 				// same query here and in FolderDownloadRequest; other servers get a different
 				// query for each request type.
@@ -224,7 +224,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 ViewQuery
+			public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 ViewQuery
 			{
 				get { return viewQuery; }
 			}
@@ -243,7 +243,7 @@ namespace DocumentImport
 			{
 				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
 				bool recoverCounter = true;
-				__n9571a7e38acef1757c493517.FileItem item = null;
+				RemoteSiteModel.FileItem item = null;
 				try
 				{
 					recoverCounter = true;
@@ -339,7 +339,7 @@ namespace DocumentImport
 		{
 			internal FolderDownloadRequest(
 				ImportTask task,
-				__n9571a7e38acef1757c493517.DocumentSource info,
+				RemoteSiteModel.DocumentSource info,
 				int index,
 				Dictionary<string, object> builtInColumnValues,
 				FolderOption option)
@@ -357,7 +357,7 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950();
+				this.viewQuery = new RemoteSiteModel.__n0d77f28bb91e25be3b67b950();
 				if (this.web.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
 				{
 					this.viewQuery.iNo03Z(Messages.ber());
@@ -397,7 +397,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 ViewQuery
+			public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 ViewQuery
 			{
 				get { return viewQuery; }
 			}
@@ -430,7 +430,7 @@ namespace DocumentImport
 					{
 						recoverCounter = true;
 						
-						__n9571a7e38acef1757c493517.DocumentSource item;
+						RemoteSiteModel.DocumentSource item;
 						if(blockCollectedCount == 0)
 						{
 							task.CompletedSize = 0;
@@ -528,7 +528,7 @@ namespace DocumentImport
 			/// A null FieldSet leaves all three flags false. If a read throws, the flags read
 			/// before the failure keep their values and the error is only logged.
 			/// </summary>
-			public ListVersioningState(__n9571a7e38acef1757c493517.FieldSet iri)
+			public ListVersioningState(RemoteSiteModel.FieldSet iri)
 			{
 				try
 				{
@@ -581,7 +581,7 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesName(__n9571a7e38acef1757c493517.NamedField field)
+			public bool MatchesName(RemoteSiteModel.NamedField field)
 			{
 				// Ordinal, case-sensitive comparison, unlike the title and name filters below.
 				return string.Equals(field.__ne4a280d20f0fb19bff4121a7, Column.GetDisplayName());
@@ -594,7 +594,7 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesTitle(__n9571a7e38acef1757c493517.NamedField field)
+			public bool MatchesTitle(RemoteSiteModel.NamedField field)
 			{
 				// Invariant culture and case-insensitive, so a title differing only in case still
 				// matches.
@@ -608,17 +608,17 @@ namespace DocumentImport
 			{
 			}
 			
-			public bool MatchesFirstValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
+			public bool MatchesFirstValue(RemoteSiteModel.ColumnMapping columnMapping)
 			{
 				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
-			public bool MatchesSecondValue(__n9571a7e38acef1757c493517.NamedField field)
+			public bool MatchesSecondValue(RemoteSiteModel.NamedField field)
 			{
 				return string.Equals(field.V5SPPZ, name, StringComparison.InvariantCultureIgnoreCase);
 			}
 			
-			public bool MatchesThirdValue(__n9571a7e38acef1757c493517.ColumnMapping columnMapping)
+			public bool MatchesThirdValue(RemoteSiteModel.ColumnMapping columnMapping)
 			{
 				return string.Equals(columnMapping.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase);
 			}

@@ -122,6 +122,6 @@ namespace App.ExportFilters
 
     public partial class CamlRuleBuilder
     {
-        private static __n9571a7e38acef1757c493517.ListNode ppyWz;
+        private static RemoteSiteModel.ListNode ppyWz;
     }
 }

@@ -4,7 +4,7 @@
 // state under different names; each name here is the one a writer uses. Their four row steps, which each writer named
 // its own way, carry the XML writer's names (the other writers' overrides were renamed to them). The exporter fills
 // the headers, sets a row's values and writes the row.
-global using ColumnDefinition = __n9571a7e38acef1757c493517.ColumnDefinition;
+global using ColumnDefinition = RemoteSiteModel.ColumnDefinition;
 using System;
 using System.Collections;
 using System.Collections.Generic;

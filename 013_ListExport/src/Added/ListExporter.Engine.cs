@@ -2,12 +2,12 @@
 // from their callers: the run's item loop, the status/progress steps, names under which the class reads a value that
 // it keeps under another name, and the CAML filter rebuild.
 global using ColumnCollectionView = ListExport.MetadataColumnSelector;
-global using DocumentRecord = __n9571a7e38acef1757c493517.DocumentRecord;
-global using ExportFileVersion = __n9571a7e38acef1757c493517.ExportFileVersion;
-global using ExportItem = __n9571a7e38acef1757c493517.ExportItem;
-global using ExportView = __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62;
-global using ListViewDefinition = __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62;
-global using ViewQueryBuilder = __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950;
+global using DocumentRecord = RemoteSiteModel.DocumentRecord;
+global using ExportFileVersion = RemoteSiteModel.ExportFileVersion;
+global using ExportItem = RemoteSiteModel.ExportItem;
+global using ExportView = RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62;
+global using ListViewDefinition = RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62;
+global using ViewQueryBuilder = RemoteSiteModel.__n0d77f28bb91e25be3b67b950;
 global using ExportItemResult = ExportModel.ExportItemResult;
 global using ListItemFileResult = ExportModel.ListItemFileResult;
 using System;
@@ -39,12 +39,12 @@ namespace ListExport
             get { return templateManager; }
         }
 
-        private __n9571a7e38acef1757c493517.ExportContext _sourceList
+        private RemoteSiteModel.ExportContext _sourceList
         {
             get { return currentList; }
         }
 
-        private __n9571a7e38acef1757c493517.ExportContext _CurrentItem
+        private RemoteSiteModel.ExportContext _CurrentItem
         {
             get { return currentList; }
         }
@@ -297,7 +297,7 @@ namespace ListExport
         private sealed class ExportContext
         {
             internal ListExporter Owner;
-            internal __n9571a7e38acef1757c493517.DocumentRecord Document;
+            internal RemoteSiteModel.DocumentRecord Document;
 
             internal string ExportPermissions()
             {
@@ -306,12 +306,12 @@ namespace ListExport
         }
 
         /// <summary>The item's role assignments as the permissions column holds them.</summary>
-        private string ExportListItemPermissions(__n9571a7e38acef1757c493517.ExportItem item)
+        private string ExportListItemPermissions(RemoteSiteModel.ExportItem item)
         {
             return ReadItemPermissions(item.GetParentList(), item.Item.ID);
         }
 
-        private string ReadItemPermissions(__n9571a7e38acef1757c493517.ExportContext list, int itemId)
+        private string ReadItemPermissions(RemoteSiteModel.ExportContext list, int itemId)
         {
             using (Microsoft.SharePoint.Client.ClientContext context = new Microsoft.SharePoint.Client.ClientContext(list.GetWebUrl()))
             {
@@ -330,8 +330,8 @@ namespace ListExport
     // What the engine's list view requests call on an item handler (each handler holds these).
     public partial interface IListItemExportHandler
     {
-        void Prepare(ListExporter owner, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath);
-        __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query);
+        void Prepare(ListExporter owner, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath);
+        RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query);
         void Export(ExportModel.ExportItemResult itemResult);
     }
 
@@ -413,7 +413,7 @@ namespace ExportModel
 
         public object GetObject(string url, ref RemoteObjectType objectType)
         {
-            return __n9571a7e38acef1757c493517.RemoteObjectResolver.Resolve(web, url, ref objectType);
+            return RemoteSiteModel.RemoteObjectResolver.Resolve(web, url, ref objectType);
         }
 
         /// <summary>True where the web's role assignments can be read by the user.</summary>
@@ -581,7 +581,7 @@ namespace ListExport
         }
 
         /// <summary>The unique id of the list item with this id.</summary>
-        private string GetItemUniqueId(__n9571a7e38acef1757c493517.ExportContext list, string id)
+        private string GetItemUniqueId(RemoteSiteModel.ExportContext list, string id)
         {
             using (Microsoft.SharePoint.Client.ClientContext context = new Microsoft.SharePoint.Client.ClientContext(list.GetWebUrl()))
             {
@@ -594,7 +594,7 @@ namespace ListExport
         }
 
         /// <summary>The kinds of principal the permission rows list (users, groups).</summary>
-        private string GetPermissibleEntities(bool users, bool groups, __n9571a7e38acef1757c493517.ExportContext list)
+        private string GetPermissibleEntities(bool users, bool groups, RemoteSiteModel.ExportContext list)
         {
             List<string> kinds = new List<string>();
             if (users) kinds.Add(Microsoft.SharePoint.Client.Utilities.PrincipalType.User.ToString());
@@ -603,7 +603,7 @@ namespace ListExport
         }
 
         /// <summary>The folder name an item's files go in: its title, cleaned of invalid characters.</summary>
-        private string GetPhysicalFileFolderName(__n9571a7e38acef1757c493517.ExportItem item, RemoteObjectType objectType)
+        private string GetPhysicalFileFolderName(RemoteSiteModel.ExportItem item, RemoteObjectType objectType)
         {
             return SanitizeFileName(item.GetTitle());
         }
@@ -636,19 +636,19 @@ namespace ListExport
         }
 
         /// <summary>Creates the folder of a document's own folder tree under the export folder.</summary>
-        private void ExportFolderTree(__n9571a7e38acef1757c493517.DocumentRecord document, string processPath, string directoryPath, Guid mappingId)
+        private void ExportFolderTree(RemoteSiteModel.DocumentRecord document, string processPath, string directoryPath, Guid mappingId)
         {
             if (!Directory.Exists(processPath)) Directory.CreateDirectory(processPath);
         }
 
         /// <summary>Records the item's row before its files are exported.</summary>
-        private void ExportItemDetails(__n9571a7e38acef1757c493517.ExportItemInfo item, string destPath, string fileName, Guid webId)
+        private void ExportItemDetails(RemoteSiteModel.ExportItemInfo item, string destPath, string fileName, Guid webId)
         {
             AddOrUpdateItemRow(item.__na125081a0ea7a5c88b26f709(), destPath, 0, 0, 0, 0);
         }
 
         /// <summary>Creates the item's folder under the destination.</summary>
-        private void ExportItemFile(__n9571a7e38acef1757c493517.ExportItemInfo item, bool isFolderObject, bool createTopLevelFolder, string destPath, string parentFolderName, ExportItemInfo itemInfo, ref bool applyFolderTime)
+        private void ExportItemFile(RemoteSiteModel.ExportItemInfo item, bool isFolderObject, bool createTopLevelFolder, string destPath, string parentFolderName, ExportItemInfo itemInfo, ref bool applyFolderTime)
         {
             if (!_exportSettings.FileOptions.ExportPhysicalFile) return;
             string folder = isFolderObject ? Path.Combine(destPath, SanitizeFileName(item.GetName())) : destPath;
@@ -660,7 +660,7 @@ namespace ListExport
         }
 
         /// <summary>Creates a folder entry's folder; the destination moves into it.</summary>
-        private void ExportFolderEntry(bool isFolder, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, ref string destPath, ExportItemInfo itemInfo, ref bool applyFolderTime)
+        private void ExportFolderEntry(bool isFolder, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, ref string destPath, ExportItemInfo itemInfo, ref bool applyFolderTime)
         {
             if (isFolder && _exportSettings.FileOptions.ExportPhysicalFile && !Directory.Exists(destPath))
             {
@@ -670,7 +670,7 @@ namespace ListExport
         }
 
         /// <summary>Exports the item's metadata row (its files go with the view's requests); false when it failed.</summary>
-        private bool QueueExportRequests(__n9571a7e38acef1757c493517.ExportItemInfo item, bool result, bool isPageExport, bool createParentFolder, string fileName, string destPath, string parentFolderPath, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, double fileSize, ExportItemInfo itemInfo)
+        private bool QueueExportRequests(RemoteSiteModel.ExportItemInfo item, bool result, bool isPageExport, bool createParentFolder, string fileName, string destPath, string parentFolderPath, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, double fileSize, ExportItemInfo itemInfo)
         {
             try
             {
@@ -755,7 +755,7 @@ namespace ListExport
             private string checkedOutTo = string.Empty;
 
             /// <summary>The url of a link value ("url, description"); an error text for a value that is no link.</summary>
-            public string ResolveFileLink(string value, __n9571a7e38acef1757c493517.ExportContext list, ref string resolved, bool description)
+            public string ResolveFileLink(string value, RemoteSiteModel.ExportContext list, ref string resolved, bool description)
             {
                 if (string.IsNullOrEmpty(value)) return string.Empty;
                 int comma = value.IndexOf(", ", StringComparison.Ordinal);
@@ -764,7 +764,7 @@ namespace ListExport
             }
 
             /// <summary>The login names of a user value ("id;#name;#id;#name"), joined by ';'.</summary>
-            public string ResolveUserValue(object item, FieldValueResolver resolver, string value, __n9571a7e38acef1757c493517.ExportContext list, ref string error)
+            public string ResolveUserValue(object item, FieldValueResolver resolver, string value, RemoteSiteModel.ExportContext list, ref string error)
             {
                 if (string.IsNullOrEmpty(value)) return string.Empty;
                 string[] parts = value.Split(new[] { ";#" }, StringSplitOptions.None);
@@ -775,7 +775,7 @@ namespace ListExport
                 return result;
             }
 
-            public string ResolveValue(string siteUrl, FieldValueResolver resolver, string value, __n9571a7e38acef1757c493517.ExportContext list, ref string original)
+            public string ResolveValue(string siteUrl, FieldValueResolver resolver, string value, RemoteSiteModel.ExportContext list, ref string original)
             {
                 // Its one caller picks it by a hidden type name (ReadText134), so what it must resolve can't be told.
                 original = value;
@@ -791,7 +791,7 @@ namespace ListExport
     internal partial interface IArchiveWriter
     {
         /// <summary>The path a version (or the current document where none) is written to under the destination.</summary>
-        string PrepareExport(string absoluteDestinationPath, __n9571a7e38acef1757c493517.DocumentRecord sourceFileInstance, __n9571a7e38acef1757c493517.ExportFileVersion version, bool createVersionFolder);
+        string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion version, bool createVersionFolder);
     }
 }
 

@@ -1,6 +1,6 @@
 // Fields of the engine ListExporter (ExportJobBase half) and its nested handlers that the class reads and writes and no
 // file declares; each typed from its uses (several are the same value under the names the halves read it by).
-global using ExportEnvironment = __n9571a7e38acef1757c493517.ExportContext;
+global using ExportEnvironment = RemoteSiteModel.ExportContext;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -443,7 +443,7 @@ namespace ListExport
         private string DestinationPath;
         private string displayText;
         private string docSetCurrentItemInSubItemLoopCount;
-        private __n9571a7e38acef1757c493517.ExportContext currentList;
+        private RemoteSiteModel.ExportContext currentList;
         private string effectiveServerType;
         private string ErrorDetail;
         private string ErrorMessage;
@@ -515,7 +515,7 @@ namespace ListExport
         private int SkippedCount;
         private int skippedItemCount;
         private string skipReason;
-        private __n9571a7e38acef1757c493517.ExportContext sourceList;
+        private RemoteSiteModel.ExportContext sourceList;
         private int StatusCode;
         private string statusMessage;
         private string StatusText;
@@ -550,28 +550,28 @@ namespace ListExport
         {
             private string QhSTl;
             private string bIbmf;
-            private __n9571a7e38acef1757c493517.ExportContext currentList;
+            private RemoteSiteModel.ExportContext currentList;
             private string pp;
             private ListExporter pq;
             private int pr;
             private int ps;
-            private __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
+            private RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
         }
 
         partial class FolderRequestPayload
         {
             private string bIbmf;
-            private __n9571a7e38acef1757c493517.ExportContext currentList;
+            private RemoteSiteModel.ExportContext currentList;
             private string pj;
             private ListExporter pk;
             private int pl;
-            private __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
+            private RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 yfvVX;
         }
 
         partial class ItemExporter
         {
-            private __n9571a7e38acef1757c493517.ExportContext sourceList;
-            private __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view;
+            private RemoteSiteModel.ExportContext sourceList;
+            private RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view;
         }
 
         partial class SearchResultExporter
@@ -591,11 +591,11 @@ namespace ListExport
         /// <summary>The item/folder CAML filter (filterQuery, built by ApplyFilterRules) under the name the item handlers read it by.</summary>
         private string clImz { get { return filterQuery; } set { filterQuery = value; } }
         private int fileCollection;
-        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b filterProperties;
+        private RemoteSiteModel.__n456d25e4a4fa10c95adecd8b filterProperties;
         private string gc;
         private int GfrrfZ;
         private ExportModel.RemoteClientFactory hd;
-        private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b listColumns;
+        private RemoteSiteModel.__n456d25e4a4fa10c95adecd8b listColumns;
         private bool isAccountExportExceeded;
         private bool isItemSkipped;
         private string itemAppendedPath;
@@ -614,7 +614,7 @@ namespace ListExport
         private string MetadataPath;
         private string searchResultUrl;
         private int pageMaximumLimit;
-        private __n9571a7e38acef1757c493517.ListNode ppyWz;
+        private RemoteSiteModel.ListNode ppyWz;
         private List<App.ExportFilters.CompositeRule> rulesCollectionObject;
         private double totalDocumentSize;
         private int handledItemCount;
@@ -622,13 +622,13 @@ namespace ListExport
         partial class FolderExportHandler
         {
             private Guid viewGuid;
-            private __n9571a7e38acef1757c493517.ListNode ppyWz;
+            private RemoteSiteModel.ListNode ppyWz;
         }
 
         partial class FolderRequestPayload
         {
             private Guid viewGuid;
-            private __n9571a7e38acef1757c493517.ListNode ppyWz;
+            private RemoteSiteModel.ListNode ppyWz;
         }
     }
 }

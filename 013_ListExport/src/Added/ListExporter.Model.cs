@@ -8,9 +8,9 @@ using System.Collections.Generic;
 using System.Xml;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A collection the engine walks as a CollectionBase (lists of a web, sub-webs, sub-folders).</summary>
     public class NodeCollection : CollectionBase
@@ -265,7 +265,7 @@ namespace ListExport
     public static class EngineModelExtensions
     {
         // ---- ExportContext: the list being exported ----
-        public static string __na125081a0ea7a5c88b26f709(this ExportContext list) { return __n9571a7e38acef1757c493517.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
+        public static string __na125081a0ea7a5c88b26f709(this ExportContext list) { return RemoteSiteModel.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
         public static string BYp5WZ(this ExportContext list) { return list.GetTitle(); }
         public static Guid __n75d6f53eed260574c386292f(this ExportContext list) { return list.GetId(); }
         public static int __nc70b9b68fafe49b265fd7b7b(this ExportContext list) { return list.GetBaseTemplate(); }
@@ -363,7 +363,7 @@ namespace ListExport
         /// <summary>The list, folder, item or document a url of the web points at, and its kind.</summary>
         public static object __n86160922911807d518cf89cb(this ListNode node, string url, ref RemoteObjectType objectType)
         {
-            return __n9571a7e38acef1757c493517.RemoteObjectResolver.ResolveInWeb(node.Web, url, ref objectType);
+            return RemoteSiteModel.RemoteObjectResolver.ResolveInWeb(node.Web, url, ref objectType);
         }
 
         public static void Dispose(this ListNode node)
@@ -371,12 +371,12 @@ namespace ListExport
         }
 
         // ---- SPVersion ----
-        public static __n9571a7e38acef1757c493517.ServerFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) { return new __n9571a7e38acef1757c493517.ServerFamily(version.Family); }
+        public static RemoteSiteModel.ServerFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) { return new RemoteSiteModel.ServerFamily(version.Family); }
     }
 
 }
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     public partial class DocumentRecord
     {
@@ -423,7 +423,7 @@ namespace ListExport
             this.version = version;
         }
 
-        public __n9571a7e38acef1757c493517.ExportItem GetItem() { return new __n9571a7e38acef1757c493517.ExportItem(version.Item); }
+        public RemoteSiteModel.ExportItem GetItem() { return new RemoteSiteModel.ExportItem(version.Item); }
         public DateTime GetModified() { return version.Created; }
         public System.Version GetVersionNumber() { return version.ID; }
         public Hashtable GetProperties() { return version.Item.ListItemProperties; }
@@ -463,13 +463,13 @@ namespace ListExport
         }
 
         /// <summary>The attachment of this name as a document of the item's list.</summary>
-        internal __n9571a7e38acef1757c493517.DocumentRecord Find(string name)
+        internal RemoteSiteModel.DocumentRecord Find(string name)
         {
             foreach (object url in attachments)
             {
                 string text = Convert.ToString(url);
                 if (string.Equals(System.IO.Path.GetFileName(text), name, StringComparison.OrdinalIgnoreCase))
-                    return new __n9571a7e38acef1757c493517.DocumentRecord(attachments.Item.ContainingList.GetFile(text));
+                    return new RemoteSiteModel.DocumentRecord(attachments.Item.ContainingList.GetFile(text));
             }
             return null;
         }
@@ -537,15 +537,15 @@ namespace ListExport
     public static partial class EngineModelExtensions2
     {
         // ---- ExportContext: the site connection of the list ----
-        public static SiteConnection GetConnection(this __n9571a7e38acef1757c493517.ExportContext list) { return new SiteConnection(list.GetParentWeb()); }
-        public static SiteConnection GetContext(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetConnection(); }
-        public static SiteConnection GetSiteContext(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetConnection(); }
+        public static SiteConnection GetConnection(this RemoteSiteModel.ExportContext list) { return new SiteConnection(list.GetParentWeb()); }
+        public static SiteConnection GetContext(this RemoteSiteModel.ExportContext list) { return list.GetConnection(); }
+        public static SiteConnection GetSiteContext(this RemoteSiteModel.ExportContext list) { return list.GetConnection(); }
 
         /// <summary>The list's views.</summary>
-        public static ListViews GetViews(this __n9571a7e38acef1757c493517.ExportContext list) { return new ListViews(list.List); }
+        public static ListViews GetViews(this RemoteSiteModel.ExportContext list) { return new ListViews(list.List); }
 
         /// <summary>The columns of the list by their id.</summary>
-        public static ColumnMappings GetColumnMappings(this __n9571a7e38acef1757c493517.ExportContext list) { return new ColumnMappings(list.GetListFields()); }
+        public static ColumnMappings GetColumnMappings(this RemoteSiteModel.ExportContext list) { return new ColumnMappings(list.GetListFields()); }
 
         // ---- SPWeb ----
         public static string GetName(this SPWeb web) { return web.Title; }
@@ -565,39 +565,39 @@ namespace ListExport
     }
 
     /// <summary>The views of a list.</summary>
-    public class ListViews : IEnumerable<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62>
+    public class ListViews : IEnumerable<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62>
     {
-        private readonly List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62> views = new List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62>();
-        private readonly __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 defaultView;
+        private readonly List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62> views = new List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62>();
+        private readonly RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 defaultView;
 
         public ListViews(SPList list)
         {
             foreach (SPView view in list.Views)
             {
-                var wrapped = new __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62(view);
+                var wrapped = new RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62(view);
                 views.Add(wrapped);
                 if (view.IsDefaultView) defaultView = wrapped;
             }
         }
 
-        public __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 GetDefaultView() { return defaultView; }
-        public IEnumerator<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62> GetEnumerator() { return views.GetEnumerator(); }
+        public RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 GetDefaultView() { return defaultView; }
+        public IEnumerator<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62> GetEnumerator() { return views.GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return views.GetEnumerator(); }
     }
 
     /// <summary>The columns of a list by their id.</summary>
     public class ColumnMappings
     {
-        private readonly __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns;
+        private readonly RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns;
 
-        public ColumnMappings(__n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns)
+        public ColumnMappings(RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns)
         {
             this.columns = columns;
         }
 
-        public __n9571a7e38acef1757c493517.ColumnDefinition FindColumn(Guid id)
+        public RemoteSiteModel.ColumnDefinition FindColumn(Guid id)
         {
-            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in columns)
+            foreach (RemoteSiteModel.ColumnDefinition column in columns)
             {
                 if (column.Field.ID == id) return column;
             }
@@ -615,7 +615,7 @@ namespace ListExport
     /// <summary>An attachment by its name (a document of the item's attachment folder).</summary>
     public static class AttachmentLookup
     {
-        public static __n9571a7e38acef1757c493517.DocumentRecord GetAttachment(this AttachmentNames attachments, string name)
+        public static RemoteSiteModel.DocumentRecord GetAttachment(this AttachmentNames attachments, string name)
         {
             return attachments.Find(name);
         }
@@ -626,7 +626,7 @@ namespace ListExport
     {
         public string DisplayRule;
 
-        public bool IsMatch(__n9571a7e38acef1757c493517.ColumnDefinition column)
+        public bool IsMatch(RemoteSiteModel.ColumnDefinition column)
         {
             return string.Equals(column.GetInternalName(), DisplayRule, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(column.GetDisplayName(), DisplayRule, StringComparison.OrdinalIgnoreCase);
@@ -695,18 +695,18 @@ namespace ListExport
     /// <summary>The column members the engine's value formatting calls.</summary>
     public static class ColumnDefinitionCalls
     {
-        public static string GetStaticName(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetMetadataColumn(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetColumnRef(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetDestinationKey(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetInternalName(); }
-        public static string GetFriendlyType(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetTypeName(); }
-        public static bool ShowAsPercentage(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.Field.Percentage; }
-        public static System.Xml.XmlNode Vkdgi(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.GetColumnNode(); }
+        public static string GetStaticName(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetMetadataColumn(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetColumnRef(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetDestinationKey(this RemoteSiteModel.ColumnDefinition column) { return column.GetInternalName(); }
+        public static string GetFriendlyType(this RemoteSiteModel.ColumnDefinition column) { return column.GetTypeName(); }
+        public static bool ShowAsPercentage(this RemoteSiteModel.ColumnDefinition column) { return column.Field.Percentage; }
+        public static System.Xml.XmlNode Vkdgi(this RemoteSiteModel.ColumnDefinition column) { return column.GetColumnNode(); }
         /// <summary>The choices of a choice column (the values a lookup position is counted in).</summary>
-        public static System.Collections.Specialized.StringCollection GetLookupFieldValues(this __n9571a7e38acef1757c493517.ColumnDefinition column) { return column.Field.Choices; }
+        public static System.Collections.Specialized.StringCollection GetLookupFieldValues(this RemoteSiteModel.ColumnDefinition column) { return column.Field.Choices; }
 
         /// <summary>The lookup value's id part ("id;#value"); an error text where the value has none.</summary>
-        public static string GetLookupIdvalueDetails(this __n9571a7e38acef1757c493517.ColumnDefinition column, string value, ref string error)
+        public static string GetLookupIdvalueDetails(this RemoteSiteModel.ColumnDefinition column, string value, ref string error)
         {
             int hash = (value ?? string.Empty).IndexOf(";#", StringComparison.Ordinal);
             if (hash < 0)
@@ -718,14 +718,14 @@ namespace ListExport
         }
 
         /// <summary>The managed metadata term a value maps to: its label and id ("label|id").</summary>
-        public static TermMapping FindMapping(this __n9571a7e38acef1757c493517.ColumnDefinition column, string value)
+        public static TermMapping FindMapping(this RemoteSiteModel.ColumnDefinition column, string value)
         {
             int bar = (value ?? string.Empty).IndexOf('|');
             return bar < 0 ? null : new TermMapping(value.Substring(0, bar), value.Substring(bar + 1));
         }
 
         /// <summary>A mapped term's value: the mapping's target (the label takes it too).</summary>
-        public static string ResolveValue(this __n9571a7e38acef1757c493517.ColumnDefinition column, string target, string value, ref string label)
+        public static string ResolveValue(this RemoteSiteModel.ColumnDefinition column, string target, string value, ref string label)
         {
             label = target;
             return target;
@@ -756,7 +756,7 @@ namespace ListExport
     }
 }
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A version label ("2.1") as a version.</summary>
     public static class VersionLabelValue
@@ -803,14 +803,14 @@ namespace ListExport
     {
         private readonly Dictionary<Guid, ViewColumnSet> views = new Dictionary<Guid, ViewColumnSet>();
 
-        public ViewColumns(__n9571a7e38acef1757c493517.ExportContext list)
+        public ViewColumns(RemoteSiteModel.ExportContext list)
         {
-            __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns = list.GetListFields();
+            RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns = list.GetListFields();
             foreach (SPView view in list.List.Views)
             {
-                List<__n9571a7e38acef1757c493517.ColumnDefinition> viewColumns = new List<__n9571a7e38acef1757c493517.ColumnDefinition>();
-                string fields = new __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62(view).__n7833a596e91f83b1fc5ecb62();
-                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in columns)
+                List<RemoteSiteModel.ColumnDefinition> viewColumns = new List<RemoteSiteModel.ColumnDefinition>();
+                string fields = new RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62(view).__n7833a596e91f83b1fc5ecb62();
+                foreach (RemoteSiteModel.ColumnDefinition column in columns)
                 {
                     if (fields.IndexOf("\"" + column.GetInternalName() + "\"", StringComparison.Ordinal) >= 0) viewColumns.Add(column);
                 }
@@ -825,37 +825,37 @@ namespace ListExport
     public class ViewColumnSet
     {
         private readonly string name;
-        private readonly List<__n9571a7e38acef1757c493517.ColumnDefinition> columns;
+        private readonly List<RemoteSiteModel.ColumnDefinition> columns;
 
-        public ViewColumnSet(string name, List<__n9571a7e38acef1757c493517.ColumnDefinition> columns)
+        public ViewColumnSet(string name, List<RemoteSiteModel.ColumnDefinition> columns)
         {
             this.name = name;
             this.columns = columns;
         }
 
         public string GetViewName() { return name; }
-        public List<__n9571a7e38acef1757c493517.ColumnDefinition> GetMetaColumns() { return columns; }
+        public List<RemoteSiteModel.ColumnDefinition> GetMetaColumns() { return columns; }
     }
 
     public static partial class EngineModelExtensions3
     {
-        public static ViewColumns GetViewMetadataColumns(this __n9571a7e38acef1757c493517.ExportContext list) { return new ViewColumns(list); }
+        public static ViewColumns GetViewMetadataColumns(this RemoteSiteModel.ExportContext list) { return new ViewColumns(list); }
 
         // The list as the engine's run tables record it (ListExporter.RunRecords): its url, title, web, status, error,
         // versioning and step.
-        public static string __n9adad7cd7c18e76640cc5020(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetTitle(); }
-        public static string __ne8c9393ff2519c6b3e0ef511(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetWebUrl(); }
+        public static string __n9adad7cd7c18e76640cc5020(this RemoteSiteModel.ExportContext list) { return list.GetTitle(); }
+        public static string __ne8c9393ff2519c6b3e0ef511(this RemoteSiteModel.ExportContext list) { return list.GetWebUrl(); }
         /// <summary>The list's read status: 1 once its items were read.</summary>
-        public static int rlHaW(this __n9571a7e38acef1757c493517.ExportContext list) { return list.List.ItemCount >= 0 ? 1 : 0; }
+        public static int rlHaW(this RemoteSiteModel.ExportContext list) { return list.List.ItemCount >= 0 ? 1 : 0; }
         /// <summary>The error the list was read with (none once it was read).</summary>
-        public static string __n1c5b1d8e326d96069b1abf1a(this __n9571a7e38acef1757c493517.ExportContext list) { return string.Empty; }
-        public static int gZyGOZ(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetObjectType(); }
+        public static string __n1c5b1d8e326d96069b1abf1a(this RemoteSiteModel.ExportContext list) { return string.Empty; }
+        public static int gZyGOZ(this RemoteSiteModel.ExportContext list) { return list.GetObjectType(); }
         /// <summary>The content types of the list (one version-history row each).</summary>
-        public static List<__n9571a7e38acef1757c493517.ContentTypeInfo> __nbdad10256f4eaa36bf307de3(this __n9571a7e38acef1757c493517.ExportContext list)
+        public static List<RemoteSiteModel.ContentTypeInfo> __nbdad10256f4eaa36bf307de3(this RemoteSiteModel.ExportContext list)
         {
-            List<__n9571a7e38acef1757c493517.ContentTypeInfo> types = new List<__n9571a7e38acef1757c493517.ContentTypeInfo>();
+            List<RemoteSiteModel.ContentTypeInfo> types = new List<RemoteSiteModel.ContentTypeInfo>();
             foreach (SPContentType contentType in list.List.ContentTypes)
-                types.Add(new __n9571a7e38acef1757c493517.ContentTypeInfo { __ne4a280d20f0fb19bff4121a7 = contentType.Name });
+                types.Add(new RemoteSiteModel.ContentTypeInfo { __ne4a280d20f0fb19bff4121a7 = contentType.Name });
             return types;
         }
     }

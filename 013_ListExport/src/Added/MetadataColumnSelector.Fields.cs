@@ -6,9 +6,9 @@ namespace ListExport
 {
     internal partial class MetadataColumnSelector
     {
-        private __n9571a7e38acef1757c493517.ExportContext libraryIdentity;
-        private List<__n9571a7e38acef1757c493517.ColumnDefinition> uu;
-        private Dictionary<string, __n9571a7e38acef1757c493517.ColumnDefinition> ut;
+        private RemoteSiteModel.ExportContext libraryIdentity;
+        private List<RemoteSiteModel.ColumnDefinition> uu;
+        private Dictionary<string, RemoteSiteModel.ColumnDefinition> ut;
     }
 }
 
@@ -17,11 +17,11 @@ namespace ListExport
     // The same selection under the names the engine ListExporter reads it by (its ColumnCollectionView).
     internal partial class MetadataColumnSelector
     {
-        public List<__n9571a7e38acef1757c493517.ColumnDefinition> List { get { return uu; } }
-        public List<__n9571a7e38acef1757c493517.ColumnDefinition> FieldColumnDefinitions { get { return uu; } }
-        public List<__n9571a7e38acef1757c493517.ColumnDefinition> MetadataColumnList { get { return uu; } }
-        public List<__n9571a7e38acef1757c493517.ColumnDefinition> bpb { get { return uu; } }
-        public Dictionary<string, __n9571a7e38acef1757c493517.ColumnDefinition> bpc { get { return ut; } }
+        public List<RemoteSiteModel.ColumnDefinition> List { get { return uu; } }
+        public List<RemoteSiteModel.ColumnDefinition> FieldColumnDefinitions { get { return uu; } }
+        public List<RemoteSiteModel.ColumnDefinition> MetadataColumnList { get { return uu; } }
+        public List<RemoteSiteModel.ColumnDefinition> bpb { get { return uu; } }
+        public Dictionary<string, RemoteSiteModel.ColumnDefinition> bpc { get { return ut; } }
         /// <summary>The report of the selected columns the list lacks (empty when it has them all).</summary>
         public string OutputFilePath { get { return MissingColumnsMessage; } }
     }

@@ -8,7 +8,7 @@ using System.Xml;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A document of a library: a file with its list item.</summary>
     public partial class DocumentRecord : IDisposable

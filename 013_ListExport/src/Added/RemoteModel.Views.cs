@@ -8,7 +8,7 @@ using System.Collections.Generic;
 using System.Xml;
 using Pelvera.SharePoint.Remoting;
 
-namespace __n9571a7e38acef1757c493517
+namespace RemoteSiteModel
 {
     /// <summary>A view of a list.</summary>
     public class __nbe7a1d185e6dabc5b06fcc62

@@ -6,7 +6,7 @@ using System.Text;
 using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SharePoint.Remoting;
 using Diagnostics;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace ListExport
 {

@@ -8,7 +8,7 @@ namespace ListExport
         /// <summary>
         /// This function perform the runtime string variable substitution
         /// </summary>
-        private void ReplaceDateTokens(__n9571a7e38acef1757c493517.ExportItemInfo item)
+        private void ReplaceDateTokens(RemoteSiteModel.ExportItemInfo item)
         {
             try
             {
@@ -228,7 +228,7 @@ namespace ListExport
         /// <summary>
         ///  This method is used to construct the columns, if the object is list item. 
         /// </summary>
-        void FillMetadataColumns(__n9571a7e38acef1757c493517.DocumentRecord item)
+        void FillMetadataColumns(RemoteSiteModel.DocumentRecord item)
         {
 
             DateTime parsedDate = DateTime.MinValue;
@@ -249,7 +249,7 @@ namespace ListExport
                         // ignoring case; one column is always left out by its internal name.
                         foreach (Pelvera.SPListX.Exporting.Model.FieldNameCollection field in ExportSettings.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in ExportEnvironment.GetColumnDetails())
+                            foreach (RemoteSiteModel.ColumnDefinition column in ExportEnvironment.GetColumnDetails())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase)
                                      && column.GetInternalName() != StringTable.ReadStringAt5800Len22())
@@ -403,7 +403,7 @@ namespace ListExport
         ///  This method is used to construct the columns, if the object is
         /// list item. 
         /// </summary>
-        void FillMetadataColumns(__n9571a7e38acef1757c493517.ExportItemInfo item)
+        void FillMetadataColumns(RemoteSiteModel.ExportItemInfo item)
         {
 
             // This overload repeats the DocumentRecord version for folder items, reading from the
@@ -425,7 +425,7 @@ namespace ListExport
                         foreach (Pelvera.SPListX.Exporting.Model.FieldNameCollection field in
                                         ExportSettings.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in
+                            foreach (RemoteSiteModel.ColumnDefinition column in
                                      ExportEnvironment.GetColumnDetails())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase)
@@ -563,7 +563,7 @@ namespace ListExport
         /// <summary>
         ///  This method is used to construct the columns, if the object is list item. 
         /// </summary>
-        private void FillFileMetadataColumns(__n9571a7e38acef1757c493517.ExportItem item)
+        private void FillFileMetadataColumns(RemoteSiteModel.ExportItem item)
         {
             // Same mapping as FillMetadataColumns, for file items.
             DateTime parsedDate = DateTime.MinValue;
@@ -583,7 +583,7 @@ namespace ListExport
                         foreach (Pelvera.SPListX.Exporting.Model.FieldNameCollection field in
                                     ExportSettings.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in
+                            foreach (RemoteSiteModel.ColumnDefinition column in
                                     ExportEnvironment.GetColumnDetails())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase)
@@ -788,7 +788,7 @@ namespace ListExport
             return result;
         }
 
-        public bool ShouldExportItem(__n9571a7e38acef1757c493517.DocumentRecord item, string exportPath, string sourceUrl, double version)
+        public bool ShouldExportItem(RemoteSiteModel.DocumentRecord item, string exportPath, string sourceUrl, double version)
         {
             bool shouldExport = false;
 
@@ -863,7 +863,7 @@ namespace ListExport
             return shouldExport;
         }
 
-        public bool ShouldExportFile(__n9571a7e38acef1757c493517.ExportItem item, string exportPath, string sourceUrl, double version, bool forceExport)
+        public bool ShouldExportFile(RemoteSiteModel.ExportItem item, string exportPath, string sourceUrl, double version, bool forceExport)
         {
             bool shouldExport = false;
 
@@ -934,7 +934,7 @@ namespace ListExport
         /// <summary>
         /// Condtion verification while exporting list
         /// </summary>
-        public bool ShouldExportList(__n9571a7e38acef1757c493517.ExportContext context)
+        public bool ShouldExportList(RemoteSiteModel.ExportContext context)
         {
             bool shouldExport = false;
 
@@ -992,7 +992,7 @@ namespace ListExport
         /// <summary>
         /// condtion varification for folder export 
         /// </summary>
-        public bool ShouldExportFolder(__n9571a7e38acef1757c493517.ExportItemInfo item, string exportPath, double version, Guid listId)
+        public bool ShouldExportFolder(RemoteSiteModel.ExportItemInfo item, string exportPath, double version, Guid listId)
         {
             bool shouldExport = false;
 

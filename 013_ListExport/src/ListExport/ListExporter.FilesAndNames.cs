@@ -613,7 +613,7 @@ namespace ListExport
         /// <param name="itemInfo">List item</param>
         /// <param name="filePath">Original file path</param>
         /// <returns>Alternate file name</returns>
-        private string BuildAlternateListFileName(__n9571a7e38acef1757c493517.ExportItemInfo itemInfo, string filePath)
+        private string BuildAlternateListFileName(RemoteSiteModel.ExportItemInfo itemInfo, string filePath)
         {
             string alternateName = string.Empty;
             try

@@ -144,7 +144,7 @@ namespace ListExport
 
                 // ----------------------- Method Scope Variable Declaration --------------------- //
                 bool result = true;
-                __n9571a7e38acef1757c493517.DocumentRecord fileResult = null;
+                RemoteSiteModel.DocumentRecord fileResult = null;
 
                 try
                 {
@@ -236,7 +236,7 @@ namespace ListExport
             /// </summary>
             /// <param name="query">Instance of query for export</param>
             /// <returns>Query object with fields which has to be retrieved also their values have to fetch</returns>
-            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query)
             {
                 // For SPO and newer the query text is prefixed, while older servers take the query
                 // as is.
@@ -322,7 +322,7 @@ namespace ListExport
             /// <param name="view">View of the source list</param>
             /// <param name="destinationUrl">Destination of the export</param>
             /// <param name="parentENodePath">Path of the parent node</param>
-            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
             {
                 // Initializing variables declared at global level.
                 runner = runnerCore;
@@ -393,7 +393,7 @@ namespace ListExport
             /// <param name="version"></param>
             /// <param name="CreateVersionFolder"></param>
             /// <returns></returns>
-            public string PrepareExport(string absoluteDestinationPath, __n9571a7e38acef1757c493517.DocumentRecord sourceFileInstance, __n9571a7e38acef1757c493517.ExportFileVersion version, bool CreateVersionFolder)
+            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion version, bool CreateVersionFolder)
             {
                 string completePath = string.Empty;
 
@@ -627,7 +627,7 @@ namespace ListExport
             #endregion
 
             #region ---------------------- GetTagName Method -----------------------
-            public string GetTagName(__n9571a7e38acef1757c493517.DocumentRecord sourceFileInstance, __n9571a7e38acef1757c493517.ExportFileVersion fileVersion, string fileName, string versionFolderName)
+            public string GetTagName(RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion fileVersion, string fileName, string versionFolderName)
             {
                 string Tagname = string.Empty;
                 try
@@ -871,7 +871,7 @@ namespace ListExport
             /// <param name="version"></param>
             /// <param name="CreateVersionFolder"></param>
             /// <returns></returns>
-            public string PrepareExport(string absoluteDestinationPath, __n9571a7e38acef1757c493517.DocumentRecord sourceFileInstance, __n9571a7e38acef1757c493517.ExportFileVersion version, bool CreateVersionFolder)
+            public string PrepareExport(string absoluteDestinationPath, RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion version, bool CreateVersionFolder)
             {
                 try
                 {

@@ -5,7 +5,7 @@ using System.Xml;
 using System.Globalization;
 using App.ExportFilters;
 using Pelvera.SPListX.Exporting.Model;
-using SharePointObjects = __n9571a7e38acef1757c493517;
+using SharePointObjects = RemoteSiteModel;
 
 namespace ListExport
 {

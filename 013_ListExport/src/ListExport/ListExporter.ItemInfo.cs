@@ -201,7 +201,7 @@ namespace ListExport
         /// Loads the list-level fields. Item-specific values are cleared so earlier items do not
         /// carry over.
         /// </summary>
-        private void LoadItemInfo(__n9571a7e38acef1757c493517.ExportContext value)
+        private void LoadItemInfo(RemoteSiteModel.ExportContext value)
         {
             listId = String.Empty;
             webId = String.Empty;
@@ -329,7 +329,7 @@ namespace ListExport
             return treeLevel;
         }
         
-        private void LoadFolderInfo(__n9571a7e38acef1757c493517.ExportItemInfo value)
+        private void LoadFolderInfo(RemoteSiteModel.ExportItemInfo value)
         {
             fileExtension = String.Empty;
             folderCreatedDate = DateTime.Now;
@@ -370,7 +370,7 @@ namespace ListExport
         /// per version, and saves the XML next to the metadata files. Any failure is logged and the
         /// method returns normally.
         /// </summary>
-        private void WriteMetadataFile(__n9571a7e38acef1757c493517.ExportItemInfo exportItemInfo, Guid fileFieldMappingCollectionId, string directoryPath)
+        private void WriteMetadataFile(RemoteSiteModel.ExportItemInfo exportItemInfo, Guid fileFieldMappingCollectionId, string directoryPath)
         {
             try
             {
@@ -500,7 +500,7 @@ namespace ListExport
         /// Converts a date attribute from the version XML into a DateTime using the list's format
         /// and culture. It never throws.
         /// </summary>
-        private DateTime ParseDateValue(string value, __n9571a7e38acef1757c493517.ExportItemInfo exportItemInfo)
+        private DateTime ParseDateValue(string value, RemoteSiteModel.ExportItemInfo exportItemInfo)
         {
             // DateTime.Now is returned only when an exception occurs before any parse assigns a
             // value.

@@ -15,7 +15,7 @@ namespace ListExport
         #region Metadata Files
         #region All Listitem
 
-        private double ExportListItems(__n9571a7e38acef1757c493517.ExportContext listItem, Hashtable fields, Hashtable dictStructureUrls, string metaDataFileName, string metaDataStorageFolderPath, System.Guid objectGuid, bool isBestVersion)
+        private double ExportListItems(RemoteSiteModel.ExportContext listItem, Hashtable fields, Hashtable dictStructureUrls, string metaDataFileName, string metaDataStorageFolderPath, System.Guid objectGuid, bool isBestVersion)
         {
 
             double totalItemExportSize = 0;
@@ -210,7 +210,7 @@ namespace ListExport
         /// <summary>
         /// FillExportRecord used for adding Metadata info for documents and file attachments
         /// </summary>
-        private void FillExportRecord(__n9571a7e38acef1757c493517.ExportContext listItem, Hashtable fields, string metaDataFileName, string metaDataStorageFolderPath, Guid objectGuid, Dictionary<string, string> listFields)
+        private void FillExportRecord(RemoteSiteModel.ExportContext listItem, Hashtable fields, string metaDataFileName, string metaDataStorageFolderPath, Guid objectGuid, Dictionary<string, string> listFields)
         {
             if (xmlHelper == null)
             {

@@ -7,7 +7,7 @@ using System.Runtime.InteropServices;
 using System.Text;
 using System.Web;
 using Diagnostics;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SPListX.Exporting.Model;
@@ -468,7 +468,7 @@ namespace ListExport
         /// on the source kind and the physical file, metadata and permission settings. Does nothing
         /// unless the writer exists and is ready.
         /// </summary>
-        private void WriteHeaders(__n9571a7e38acef1757c493517.ExportContext context)
+        private void WriteHeaders(RemoteSiteModel.ExportContext context)
         {
             if (metadataWriter != null && metadataWriter.IsReady)
             {
@@ -569,7 +569,7 @@ namespace ListExport
         /// string when it parses under the context culture as UTC. Values that do not parse are
         /// kept as read.
         /// </summary>
-        private void ParseDates(Hashtable properties, __n9571a7e38acef1757c493517.ExportContext context, ref string modifiedby, ref string modifiedon)
+        private void ParseDates(Hashtable properties, RemoteSiteModel.ExportContext context, ref string modifiedby, ref string modifiedon)
         {
             try
             {
@@ -759,7 +759,7 @@ namespace ListExport
         /// field values keyed by canonical type, normalising dates and users. Errors per column are
         /// collected and appended to errorSummary.
         /// </summary>
-        private void ApplyFieldValues(__n9571a7e38acef1757c493517.ExportContext context, bool useItemValues, Hashtable itemValues, Hashtable fieldValues)
+        private void ApplyFieldValues(RemoteSiteModel.ExportContext context, bool useItemValues, Hashtable itemValues, Hashtable fieldValues)
         {
             object value = null;
             string columnName = string.Empty;

@@ -19,7 +19,7 @@ namespace ListExport
         /// Exports one list node and then, depth first, its subfolders. Every exception is logged
         /// and swallowed, so a caller never sees a failure from a node.
         /// </summary>
-        private void ExportListNode(__n9571a7e38acef1757c493517.ListNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
+        private void ExportListNode(RemoteSiteModel.ListNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
         {
             try
             {
@@ -124,7 +124,7 @@ namespace ListExport
                 if (ExportListEntries(d, strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
                     return;
 
-                foreach (__n9571a7e38acef1757c493517.ListNode subfolder in (CollectionBase)d.X9dXm())
+                foreach (RemoteSiteModel.ListNode subfolder in (CollectionBase)d.X9dXm())
                 {
                     try
                     {
@@ -150,7 +150,7 @@ namespace ListExport
         #endregion
 
         #region WEBFOLDERFILE
-        private void ExportFolderNode(__n9571a7e38acef1757c493517.FolderNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
+        private void ExportFolderNode(RemoteSiteModel.FolderNode d, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
         {
             try
             {
@@ -168,7 +168,7 @@ namespace ListExport
                     return;
 
 
-                foreach (__n9571a7e38acef1757c493517.FolderNode subfiles in (CollectionBase)d.__n28273976d8f756900d80353c())
+                foreach (RemoteSiteModel.FolderNode subfiles in (CollectionBase)d.__n28273976d8f756900d80353c())
                 {
                     try
                     {
@@ -199,7 +199,7 @@ namespace ListExport
         #region For Exporting items from SharePoint list
 
         #region SPD.RemoteObjectType=LIST
-        private ListExporter.ProcessState ExportListEntries(__n9571a7e38acef1757c493517.ListNode oWebinformation, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
+        private ListExporter.ProcessState ExportListEntries(RemoteSiteModel.ListNode oWebinformation, string strrootfolder, ref string strSPURL, ref string strListname, string strErrPath)
         {
             string strFeatures = string.Empty;
 
@@ -209,7 +209,7 @@ namespace ListExport
             {
                 ResetCounters();
 
-                __n9571a7e38acef1757c493517.WebListCollection oLists = null;
+                RemoteSiteModel.WebListCollection oLists = null;
 
                 #region if (ExportSettings.ListRuleSettings.ApplyExportCondition == true)
                 // When a list rule applies, oLists is narrowed by the built query; an empty query
@@ -242,7 +242,7 @@ namespace ListExport
                     // paths.
                     hh = strrootfolder;
 
-                    foreach (__n9571a7e38acef1757c493517.ExportContext olistinformation in (CollectionBase)oLists)
+                    foreach (RemoteSiteModel.ExportContext olistinformation in (CollectionBase)oLists)
                     {
                         try
                         {
@@ -349,11 +349,11 @@ namespace ListExport
         {
             SPD.RequestManagement.RemoteObjectType objType;
             object objSearchResults;
-            __n9571a7e38acef1757c493517.ExportContext oSite;
-            __n9571a7e38acef1757c493517.ExportItemInfo oList;
-            __n9571a7e38acef1757c493517.DocumentRecord olistitem;
+            RemoteSiteModel.ExportContext oSite;
+            RemoteSiteModel.ExportItemInfo oList;
+            RemoteSiteModel.DocumentRecord olistitem;
             string strFileName, strMainPath;
-            __n9571a7e38acef1757c493517.ExportItem olistDocumentLibraryItem;
+            RemoteSiteModel.ExportItem olistDocumentLibraryItem;
             try
             {
 
@@ -386,7 +386,7 @@ namespace ListExport
                     {
                         bon = 1;
                         boo = 0;
-                        oSite = (__n9571a7e38acef1757c493517.ExportContext)objSearchResults;
+                        oSite = (RemoteSiteModel.ExportContext)objSearchResults;
                         ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
                         ds = StringTable.ReadStringAt786Len8();
                         ed = true;
@@ -434,7 +434,7 @@ namespace ListExport
                     {
                         bon = 1;
                         boo = 0;
-                        oList = (__n9571a7e38acef1757c493517.ExportItemInfo)objSearchResults;
+                        oList = (RemoteSiteModel.ExportItemInfo)objSearchResults;
                         ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
                         ds = StringTable.ReadText232();
                         ed = true;
@@ -483,7 +483,7 @@ namespace ListExport
                     }
                     else if (objType == SPD.RequestManagement.RemoteObjectType.ListItem)
                     {
-                        olistitem = (__n9571a7e38acef1757c493517.DocumentRecord)objSearchResults;
+                        olistitem = (RemoteSiteModel.DocumentRecord)objSearchResults;
                         ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
                         ed = true;
                         el = true;
@@ -559,7 +559,7 @@ namespace ListExport
                     }
                     else if (objType == SPD.RequestManagement.RemoteObjectType.DocumentLibraryItem)
                     {
-                        olistDocumentLibraryItem = (__n9571a7e38acef1757c493517.ExportItem)objSearchResults;
+                        olistDocumentLibraryItem = (RemoteSiteModel.ExportItem)objSearchResults;
                         ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
                         el = true;
 
@@ -699,11 +699,11 @@ namespace ListExport
         /// </summary>
         internal ListExporter.ProcessState ExportSearchResults(string strBatchID, SPD.RequestManagement.RemoteObjectType objectType, object objectResult)
         {
-            __n9571a7e38acef1757c493517.ExportContext oSite;
-            __n9571a7e38acef1757c493517.ExportItemInfo oList;
-            __n9571a7e38acef1757c493517.DocumentRecord olistitem;
+            RemoteSiteModel.ExportContext oSite;
+            RemoteSiteModel.ExportItemInfo oList;
+            RemoteSiteModel.DocumentRecord olistitem;
             string strFileName, strMainPath;
-            __n9571a7e38acef1757c493517.ExportItem olistDocumentLibraryItem;
+            RemoteSiteModel.ExportItem olistDocumentLibraryItem;
 
             try
             {
@@ -775,7 +775,7 @@ namespace ListExport
                         bon = 1;
                         boo = 0;
 
-                        oSite = (__n9571a7e38acef1757c493517.ExportContext)objectResult;
+                        oSite = (RemoteSiteModel.ExportContext)objectResult;
                         ObjectUrl = oSite.__na125081a0ea7a5c88b26f709();
 
 
@@ -815,7 +815,7 @@ namespace ListExport
                     {
                         bon = 1;
                         boo = 0;
-                        oList = (__n9571a7e38acef1757c493517.ExportItemInfo)objectResult;
+                        oList = (RemoteSiteModel.ExportItemInfo)objectResult;
                         ObjectUrl = oList.__na125081a0ea7a5c88b26f709();
 
                         if (ExportSettings.FolderMetadataRules.Count == 1)
@@ -858,7 +858,7 @@ namespace ListExport
                     {
                         eh = StringTable.ReadText017();
 
-                        olistitem = (__n9571a7e38acef1757c493517.DocumentRecord)objectResult;
+                        olistitem = (RemoteSiteModel.DocumentRecord)objectResult;
                         ObjectUrl = olistitem.__na125081a0ea7a5c88b26f709();
                         el = true;
 
@@ -927,7 +927,7 @@ namespace ListExport
                     {
                         eh = StringTable.ReadText017();
 
-                        olistDocumentLibraryItem = (__n9571a7e38acef1757c493517.ExportItem)objectResult;
+                        olistDocumentLibraryItem = (RemoteSiteModel.ExportItem)objectResult;
                         ObjectUrl = olistDocumentLibraryItem.__na125081a0ea7a5c88b26f709();
                         el = true;
 

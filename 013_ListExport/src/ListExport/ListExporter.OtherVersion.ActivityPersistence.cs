@@ -647,7 +647,7 @@ namespace ListExport {
         /// Adds a list and its child rows on the first call. Later calls for the same key update
         /// only the list row.
         /// </summary>
-        void AddListRow(__n9571a7e38acef1757c493517.DocumentEntry exportListContent) {
+        void AddListRow(RemoteSiteModel.DocumentEntry exportListContent) {
             try {
                 // The row is found by the primary key set in BuildSchema.
                 DataRow drExists = listDoc.Rows.Find(exportListContent.__na125081a0ea7a5c88b26f709());
@@ -665,7 +665,7 @@ namespace ListExport {
 
                     // No column rows are written when the option is left at its default.
                     if (ExportSettings.Metadata.ExportMetadataColumns != default(MetadataOptions.ExportMetadataColumnsOptions)) {
-                        __n9571a7e38acef1757c493517.FieldMapping myColumn = null;
+                        RemoteSiteModel.FieldMapping myColumn = null;
                         if (ExportSettings.Metadata.ExportMetadataColumns == MetadataOptions.ExportMetadataColumnsOptions.ExportSelected) {
                             foreach (string fieldName in columnSelection.bwr.Keys) {
                                 myColumn = columnSelection.bwr[fieldName];
@@ -687,7 +687,7 @@ namespace ListExport {
                                 }
                             }
                         } else {
-                            foreach (__n9571a7e38acef1757c493517.FieldMapping cm in columnSelection.bwq) {
+                            foreach (RemoteSiteModel.FieldMapping cm in columnSelection.bwq) {
                                 listRepresentation.Rows.Add(new object[] {
                                                     exportListContent.__na125081a0ea7a5c88b26f709(),
                                                     cm.BYp5WZ(),
@@ -701,7 +701,7 @@ namespace ListExport {
                         ExportStrings.abp(),
                         ExportStrings.atj(),
                         ExportStrings.atk());
-                    foreach (__n9571a7e38acef1757c493517.FieldMapping clmn in (CollectionBase)exportListContent.GetListFields()) {
+                    foreach (RemoteSiteModel.FieldMapping clmn in (CollectionBase)exportListContent.GetListFields()) {
                         folderPriority.Rows.Add(new object[] {
                                                     exportListContent.__na125081a0ea7a5c88b26f709(),
                                                     clmn.GetDisplayName(),
@@ -718,7 +718,7 @@ namespace ListExport {
                             // A condition field is recorded only when no configured column matches
                             // its display name, ignoring case.
                             foreach (object eachObject in (CollectionBase)ExportConfig.GetListFields()) {
-                                if (string.Equals(((__n9571a7e38acef1757c493517.FieldMapping)eachObject).GetDisplayName(), eachField.DisplayName, StringComparison.InvariantCultureIgnoreCase)) {
+                                if (string.Equals(((RemoteSiteModel.FieldMapping)eachObject).GetDisplayName(), eachField.DisplayName, StringComparison.InvariantCultureIgnoreCase)) {
                                     typeFound = true;
                                 }
                             }

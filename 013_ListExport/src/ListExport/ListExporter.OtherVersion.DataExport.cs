@@ -27,7 +27,7 @@ namespace ListExport
         /// normalizing date values. Every mapped field gets its entry written back, even when no
         /// value is found, so stale values from the previous item are replaced.
         /// </summary>
-        private void ApplyDisplayFormats(__n9571a7e38acef1757c493517.DocumentEntry list, bool isHtmTags, Hashtable fieldList, Hashtable options)
+        private void ApplyDisplayFormats(RemoteSiteModel.DocumentEntry list, bool isHtmTags, Hashtable fieldList, Hashtable options)
         {
             object value = null;
             string internalFieldName = string.Empty;
@@ -41,7 +41,7 @@ namespace ListExport
                 // The list's culture drives every date parse and print below. An unknown culture
                 // name throws here and aborts the whole loop through the outer catch.
                 culture = new CultureInfo(list.__n1d5807abc8184973b577bed1(), false);
-                foreach (__n9571a7e38acef1757c493517.FieldMapping field in columnMappings.bwq)
+                foreach (RemoteSiteModel.FieldMapping field in columnMappings.bwq)
                 {
                     // ColumnEntry is assigned by value from the table, so every change must be
                     // stored back with settingsTable[internalFieldName] before the next field.
@@ -197,7 +197,7 @@ namespace ListExport
                                     {
                                         if (value.ToString().Contains(ExportStrings.FormatId))
                                         {
-                                            string pattern = __n9571a7e38acef1757c493517.AttachmentItem.C5vhlZ(value.ToString());
+                                            string pattern = RemoteSiteModel.AttachmentItem.C5vhlZ(value.ToString());
 
                                             fieldSetting.pu = ExportConfig.GetWeb().ResolveUserName(pattern, UserNameQueryType.Online);
                                         }
@@ -258,7 +258,7 @@ namespace ListExport
         /// Writes one cell for a field, choosing the formatter by the column type. Any exception is
         /// logged and an empty cell is written in its place, so later cells keep their columns.
         /// </summary>
-        private void WriteCellValue(ColumnEntry fieldSetting, __n9571a7e38acef1757c493517.FieldMapping field, ExportRequests.ListItem2 rawItem)
+        private void WriteCellValue(ColumnEntry fieldSetting, RemoteSiteModel.FieldMapping field, ExportRequests.ListItem2 rawItem)
         {
             try
             {
@@ -451,7 +451,7 @@ namespace ListExport
 
                             Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ProvisioningStatusColumn, ExportStrings.ReadingLatestVersion, field.GetDisplayName());
 
-                            data = field.rQfWqZ(rawItem as __n9571a7e38acef1757c493517.ExportJob);
+                            data = field.rQfWqZ(rawItem as RemoteSiteModel.ExportJob);
 
                             // List output gets entity-decoded text, while other targets keep it
                             // encoded.
@@ -538,7 +538,7 @@ namespace ListExport
         /// or 0 if the writer cannot start. Fixed columns are written first, then the mapped fields
         /// in columnMappings order, then the row is committed.
         /// </summary>
-        private double ExportData(__n9571a7e38acef1757c493517.DocumentEntry list, Hashtable fieldList, Hashtable options,
+        private double ExportData(RemoteSiteModel.DocumentEntry list, Hashtable fieldList, Hashtable options,
             string providerKeyValue, string customValues, string mdProvider, string otherValues, Guid listID, bool includeHtmTags, ExportRequests.ListItem2 rawItem, Dictionary<string, string> versionInfo)
         {
             double counts = 0;
@@ -718,7 +718,7 @@ namespace ListExport
 
                             #region fields
 
-                            foreach (__n9571a7e38acef1757c493517.FieldMapping field in columnMappings.bwq)
+                            foreach (RemoteSiteModel.FieldMapping field in columnMappings.bwq)
                             {
                                 try
                                 {

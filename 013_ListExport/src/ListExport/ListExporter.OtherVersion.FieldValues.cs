@@ -17,7 +17,7 @@ namespace ListExport
         /// <param name="mapping">Holds metadata settings information</param>
         /// <param name="format">Holds metadata column information</param>
         /// <param name="listItem">Holds the list item being exported</param>
-        private void WriteFieldValue(string fieldType, string fieldValue, __n9571a7e38acef1757c493517.FieldMapping mapping, 
+        private void WriteFieldValue(string fieldType, string fieldValue, RemoteSiteModel.FieldMapping mapping, 
             Pelvera.SPListX.Exporting.Model.MetadataFormats format, 
             ExportRequests.ListItem2 listItem)
         {
@@ -37,7 +37,7 @@ namespace ListExport
                         {
                             string itemValue = string.Empty;
                             Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bha(), mapping.GetDisplayName());
-                            itemValue = mapping.rQfWqZ((ExportRequests.ListItem2)((object)listItem as __n9571a7e38acef1757c493517.ExportJob));
+                            itemValue = mapping.rQfWqZ((ExportRequests.ListItem2)((object)listItem as RemoteSiteModel.ExportJob));
                             if (MetadataFileWriter.IsList)
                             {
                                 itemValue = System.Web.HttpUtility.HtmlDecode(itemValue);
@@ -401,7 +401,7 @@ namespace ListExport
         /// <param name="metadataTemplate">object - Holds metadata settings information</param>
         /// <param name="position">string - Holds postion variable based on the caller</param>
         /// <returns>Returns framed lookup metadata column value</returns>
-        private string ReplaceFormatTokens(string perColumn, string dataFormat, __n9571a7e38acef1757c493517.FieldMapping metadataTemplate, string position)
+        private string ReplaceFormatTokens(string perColumn, string dataFormat, RemoteSiteModel.FieldMapping metadataTemplate, string position)
         {
             string displayValue = position;
             string errorMessage = string.Empty;

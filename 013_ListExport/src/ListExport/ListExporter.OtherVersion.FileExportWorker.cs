@@ -13,7 +13,7 @@ namespace ListExport
     using ExportRequests;
     using Logging;
     using __na4e095aa78f13ad9dfa25156;
-    using __n9571a7e38acef1757c493517;
+    using RemoteSiteModel;
     using Pelvera.SharePoint.Remoting.RequestManagement;
     using Pelvera.SharePoint.Remoting.sharepoint.soap;
     using Pelvera.SharePoint.Remoting.sharepoint;

@@ -10,7 +10,7 @@ using ExportRequests;
 using Logging;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SPListX.Exporting.ProcessManagement;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using __na4e095aa78f13ad9dfa25156;
 
 namespace ListExport

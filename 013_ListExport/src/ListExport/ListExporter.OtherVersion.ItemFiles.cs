@@ -8,7 +8,7 @@ using ExportContracts;
 using Logging;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using __na4e095aa78f13ad9dfa25156;
 using ExportVersionType = Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType;
 

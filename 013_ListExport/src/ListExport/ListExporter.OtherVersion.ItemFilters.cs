@@ -7,7 +7,7 @@ using System.Linq;
 using System.Text;
 using System.Threading.Tasks;
 using System.Xml;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.Search;
@@ -28,7 +28,7 @@ namespace ListExport
         /// retained dates even on those early returns.
         /// </summary>
         private bool ExportItem(string itemUrl, string folderPath, bool createFolder, double depth, object entry,
-           __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 parentFolder, ListExporter.ExportState state)
+           RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 parentFolder, ListExporter.ExportState state)
         {
             bool hasError = false;
             bool folderCreated = false, isViewExport = false;

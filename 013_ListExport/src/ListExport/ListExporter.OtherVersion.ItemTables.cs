@@ -13,7 +13,7 @@ namespace ListExport
         /// only its message, so an exception part way through leaves the row with only the columns
         /// written before the throw, and the export goes on with the next item.
         /// </summary>
-        private void WriteItemExport(__n9571a7e38acef1757c493517.DocumentEntry entry,
+        private void WriteItemExport(RemoteSiteModel.DocumentEntry entry,
             System.Collections.Hashtable properties, string itemUrl, string fileLocation, Guid listId,
             System.Collections.Generic.Dictionary<string, string> values)
         {

@@ -5,7 +5,7 @@ using System.Data;
 using System.IO;
 using System.Threading.Tasks;
 using Pelvera.SPListX.Exporting.Model;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using __na4e095aa78f13ad9dfa25156;
 using a;
 namespace ListExport

@@ -1,4 +1,4 @@
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using ExportContracts;
 using Logging;
 using System;

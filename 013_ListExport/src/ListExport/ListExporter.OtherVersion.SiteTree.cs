@@ -53,7 +53,7 @@ namespace ListExport
         /// finally on every path, including the early returns, so a caller must not use it after
         /// this call.
         /// </summary>
-        private void ExportSiteTree(__n9571a7e38acef1757c493517.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
+        private void ExportSiteTree(RemoteSiteModel.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
         {
             try
             {
@@ -358,7 +358,7 @@ namespace ListExport
                 {
                     return;
                 }
-                foreach (__n9571a7e38acef1757c493517.SiteNode childSite in site.X9dXm())
+                foreach (RemoteSiteModel.SiteNode childSite in site.X9dXm())
                 {
                     try
                     {
@@ -387,7 +387,7 @@ namespace ListExport
         /// Same rule logic as ExportSiteTree, but for web nodes. Here the web is not disposed, and
         /// no folder-creation report row is written.
         /// </summary>
-        private void ExportWebTree(__n9571a7e38acef1757c493517.WebNode web, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
+        private void ExportWebTree(RemoteSiteModel.WebNode web, string exportPath, ref string sourceUrl, ref string listUrl, string fileName, bool isTopLevel)
         {
             try
             {
@@ -566,7 +566,7 @@ namespace ListExport
                 {
                     return;
                 }
-                foreach (__n9571a7e38acef1757c493517.WebNode childWeb in web.__n28273976d8f756900d80353c())
+                foreach (RemoteSiteModel.WebNode childWeb in web.__n28273976d8f756900d80353c())
                 {
                     try
                     {
@@ -588,13 +588,13 @@ namespace ListExport
         /// Exports every list of the site that passes the list rules. It returns Break as soon as
         /// an item export asks to stop; any other outcome, including errors, returns None.
         /// </summary>
-        private ListExporter.ProcessState ExportSiteLists(__n9571a7e38acef1757c493517.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName)
+        private ListExporter.ProcessState ExportSiteLists(RemoteSiteModel.SiteNode site, string exportPath, ref string sourceUrl, ref string listUrl, string fileName)
         {
             string itemFileName = string.Empty;
             try
             {
                 ResetCounters();
-                __n9571a7e38acef1757c493517.ListCollection lists = null;
+                RemoteSiteModel.ListCollection lists = null;
                 if (ExportSettings.ListRuleSettings.ApplyExportCondition)
                 {
                     // An empty query from the list rules falls back to reading all lists, so rules
@@ -617,7 +617,7 @@ namespace ListExport
                 if (lists.Count > 0)
                 {
                     eg = exportPath;
-                    foreach (__n9571a7e38acef1757c493517.DocumentEntry list in lists)
+                    foreach (RemoteSiteModel.DocumentEntry list in lists)
                     {
                         try
                         {

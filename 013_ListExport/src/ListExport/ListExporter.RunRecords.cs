@@ -15,7 +15,7 @@ namespace ListExport
 		//<summary> 
         //To track the completed and failed source object 
         //</summary> 
-        private void SaveListRecord(__n9571a7e38acef1757c493517.ExportContext pObj)
+        private void SaveListRecord(RemoteSiteModel.ExportContext pObj)
         {
             try
             {
@@ -94,7 +94,7 @@ namespace ListExport
                     // The first version in the sequence is flagged true and every later one false,
                     // so the flag depends on the order this sequence returns. Reordering it would
                     // mark a different version.
-                    foreach (__n9571a7e38acef1757c493517.ContentTypeInfo versionHistoryUnit in pObj.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.ContentTypeInfo versionHistoryUnit in pObj.__nbdad10256f4eaa36bf307de3())
                     {
                         _VerHistoryTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 

@@ -104,7 +104,7 @@ namespace ListExport
                                         this.pv.ppyWz = null;
                                     }
 
-                                    this.pv.ppyWz = (__n9571a7e38acef1757c493517.ListNode)remoteListObject;
+                                    this.pv.ppyWz = (RemoteSiteModel.ListNode)remoteListObject;
                                     this.pv.currentList = null;
                                 }
                                 else
@@ -117,14 +117,14 @@ namespace ListExport
                                     if (objectType == RemoteObjectType.List)
                                     {
                                         this.pv.currentList = null;
-                                        this.pv.currentList = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
+                                        this.pv.currentList = (RemoteSiteModel.ExportContext)remoteListObject;
                                         this.pv.ppyWz = this.pv.currentList.GetWeb();
                                         this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
 
-                                        __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
+                                        RemoteSiteModel.DocumentRecord folderRecord = (RemoteSiteModel.DocumentRecord)remoteListObject;
                                         this.pv.currentList = folderRecord.GetList();
                                         this.pv.ppyWz = this.pv.currentList.GetWeb();
                                         this.pv.ObjectUrl = this.pv.currentList.__na125081a0ea7a5c88b26f709();
@@ -134,14 +134,14 @@ namespace ListExport
                                     }
                                     else if (objectType == RemoteObjectType.Item)
                                     {
-                                        __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
+                                        RemoteSiteModel.ExportItemInfo itemInfo = (RemoteSiteModel.ExportItemInfo)remoteListObject;
                                         this.pv.currentList = itemInfo.GetList();
                                         this.pv.ppyWz = itemInfo.GetWeb();
                                         this.pv.ObjectUrl = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
-                                        __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
+                                        RemoteSiteModel.ExportItem page = (RemoteSiteModel.ExportItem)remoteListObject;
                                         this.pv.currentList = page.GetList();
                                         this.pv.ppyWz = this.pv.currentList.GetWeb();
                                         this.pv.ObjectUrl = page.__na125081a0ea7a5c88b26f709();
@@ -200,7 +200,7 @@ namespace ListExport
                         }
                         else if (this.pv.ppyWz != null)
                         {
-                            __n9571a7e38acef1757c493517.FolderNode folderNode = this.pv.ppyWz.B6Xkh();
+                            RemoteSiteModel.FolderNode folderNode = this.pv.ppyWz.B6Xkh();
 
                             if (folderNode != null && folderNode.gXBce() != Guid.Empty)
                             {
@@ -243,7 +243,7 @@ namespace ListExport
             /// no template is set, and whatever had been built so far if an exception is thrown,
             /// which is logged.
             /// </summary>
-            public string GetTagName(__n9571a7e38acef1757c493517.DocumentRecord sourceFileInstance, __n9571a7e38acef1757c493517.ExportFileVersion fileVersion, string fileName, string versionFolderName)
+            public string GetTagName(RemoteSiteModel.DocumentRecord sourceFileInstance, RemoteSiteModel.ExportFileVersion fileVersion, string fileName, string versionFolderName)
             {
                 string tagName = string.Empty;
 
@@ -447,7 +447,7 @@ namespace ListExport
             /// <summary>
             /// type:Item
             /// </summary>
-            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
             {
                 this.pk = runnerCore;
                 this.currentList = sourceList;
@@ -466,7 +466,7 @@ namespace ListExport
                 this.bIbmf = this.pk.clImz;
             }
 
-            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query)
             {
                 // The value is checked against 2 to choose between two ways of building the query.
                 // In the branch for values below 2, only the filter text is used, without the view
@@ -566,7 +566,7 @@ namespace ListExport
 
                     System.IO.Path.Combine(this.pj, itemResult.Vr9RTZ());
 
-                    __n9571a7e38acef1757c493517.ExportItem csomItem = null;
+                    RemoteSiteModel.ExportItem csomItem = null;
                     try
                     {
                         // For values below 2 the item is looked up by one value. Otherwise it is
@@ -712,7 +712,7 @@ namespace ListExport
             /// <summary>
             /// type:Folder
             /// </summary>
-            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, RemoteSiteModel.ExportContext sourceList, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
             {
                 this.pq = runnerCore;
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();
@@ -731,7 +731,7 @@ namespace ListExport
                 this.bIbmf = this.pq.clImz;
             }
 
-            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
+            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query)
             {
                 if (this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
                 {
@@ -797,7 +797,7 @@ namespace ListExport
             public void Export(ExportModel.ExportItemResult itemResult)
             {
                 bool succeeded = true;
-                __n9571a7e38acef1757c493517.ExportItemInfo csomItem = null;
+                RemoteSiteModel.ExportItemInfo csomItem = null;
                 try
                 {
                     succeeded = true;

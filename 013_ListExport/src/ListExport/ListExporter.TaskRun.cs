@@ -313,7 +313,7 @@ namespace ListExport
         /// creates or appends to that view's metadata file. It also records the result row, the
         /// membership file and the permission rows.
         /// </summary>
-        private void ExportMetadata(__n9571a7e38acef1757c493517.ExportContext siteDefinition, Guid viewGuid, string viewTitle)
+        private void ExportMetadata(RemoteSiteModel.ExportContext siteDefinition, Guid viewGuid, string viewTitle)
         {
             string metadataFilePath = "";
             List<MetadataColumn> columnInformation = new List<MetadataColumn>();
@@ -602,7 +602,7 @@ namespace ListExport
         /// result row matches it, otherwise it appends, overwrites or creates according to the
         /// options.
         /// </summary>
-        private void ExportMetadata(__n9571a7e38acef1757c493517.ExportContext siteDefinition, string viewTitle)
+        private void ExportMetadata(RemoteSiteModel.ExportContext siteDefinition, string viewTitle)
         {
             string metadataFilePath = "";
             if ((_taskoptions.Metadata.CreateMetadataFile))
@@ -781,7 +781,7 @@ namespace ListExport
         /// option is on. The site row is keyed by the parent web's URL, the list row by the list's
         /// own URL.
         /// </summary>
-        private void ExportPermissions(__n9571a7e38acef1757c493517.ExportContext siteDefinition)
+        private void ExportPermissions(RemoteSiteModel.ExportContext siteDefinition)
         {
             try
             {

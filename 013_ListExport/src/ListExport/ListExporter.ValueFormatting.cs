@@ -14,7 +14,7 @@ using System.DirectoryServices.AccountManagement;
 using Diagnostics;
 using ExportHostModel;
 using ExportSettingsModel;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace ListExport
 {
@@ -25,7 +25,7 @@ namespace ListExport
         /// the old view and the client context are closed and set to null, so no handle from a
         /// previous run stays in use.
         /// </summary>
-        private void InitializeExport(__n9571a7e38acef1757c493517.ExportContext siteDetail, ref ColumnCollectionView excelAccess, bool isexportPhysicalfile)
+        private void InitializeExport(RemoteSiteModel.ExportContext siteDetail, ref ColumnCollectionView excelAccess, bool isexportPhysicalfile)
         {
             if (isexportPhysicalfile == true)
             {

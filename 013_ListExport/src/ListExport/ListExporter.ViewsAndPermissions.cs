@@ -1,6 +1,6 @@
 using Diagnostics;
 using ExportHostModel;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using ListExport;
 using Microsoft.SharePoint.Client;
 using System;
@@ -727,7 +727,7 @@ namespace ListExport
 			}
 		}
 		
-		private void ReadItemExportFlags(__n9571a7e38acef1757c493517.ExportItemInfo sitehierarchyitem, ref bool exportattach, ref bool Exportversion)
+		private void ReadItemExportFlags(RemoteSiteModel.ExportItemInfo sitehierarchyitem, ref bool exportattach, ref bool Exportversion)
 		{
 			try
 			{

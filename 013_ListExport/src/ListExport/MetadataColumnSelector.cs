@@ -34,16 +34,16 @@ namespace ListExport
         /// while the lookup keeps the unmapped column keyed by GetInternalName(). A column that throws is
         /// logged and skipped. A later duplicate key overwrites the earlier one in the lookup.
         /// </summary>
-        public MetadataColumnSelector(__n9571a7e38acef1757c493517.ExportContext context, System.Collections.ObjectModel.ReadOnlyCollection<__n9571a7e38acef1757c493517.ColumnDefinition> columns)
+        public MetadataColumnSelector(RemoteSiteModel.ExportContext context, System.Collections.ObjectModel.ReadOnlyCollection<RemoteSiteModel.ColumnDefinition> columns)
         {
             missingColumns = string.Empty;
             missingColumnsMessage = string.Empty;
             try
             {
                 libraryIdentity = context;
-                uu = new List<__n9571a7e38acef1757c493517.ColumnDefinition>();
-                ut = new Dictionary<string, __n9571a7e38acef1757c493517.ColumnDefinition>();
-                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in columns)
+                uu = new List<RemoteSiteModel.ColumnDefinition>();
+                ut = new Dictionary<string, RemoteSiteModel.ColumnDefinition>();
+                foreach (RemoteSiteModel.ColumnDefinition column in columns)
                 {
                     try
                     {
@@ -68,7 +68,7 @@ namespace ListExport
         /// empty. Inner failures are logged and skipped, and only a failure outside them is
         /// rethrown.
         /// </summary>
-        public MetadataColumnSelector(__n9571a7e38acef1757c493517.ExportContext context, System.Collections.ObjectModel.ReadOnlyCollection<string> columnNames, MetadataOptions.ExportMetadataColumnsOptions option, bool exportAll)
+        public MetadataColumnSelector(RemoteSiteModel.ExportContext context, System.Collections.ObjectModel.ReadOnlyCollection<string> columnNames, MetadataOptions.ExportMetadataColumnsOptions option, bool exportAll)
         {
             missingColumns = string.Empty;
             missingColumnsMessage = string.Empty;
@@ -83,17 +83,17 @@ namespace ListExport
                 {
                     exportOption = option;
                 }
-                uu = new List<__n9571a7e38acef1757c493517.ColumnDefinition>();
-                ut = new Dictionary<string, __n9571a7e38acef1757c493517.ColumnDefinition>();
+                uu = new List<RemoteSiteModel.ColumnDefinition>();
+                ut = new Dictionary<string, RemoteSiteModel.ColumnDefinition>();
                 if (columnNames != null)
                 {
-                    __n9571a7e38acef1757c493517.ColumnDefinition defaultColumn;
+                    RemoteSiteModel.ColumnDefinition defaultColumn;
                     switch (exportOption)
                     {
                         case MetadataOptions.ExportMetadataColumnsOptions.ExportAll:
                             try
                             {
-                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.GetListFields())
+                                foreach (RemoteSiteModel.ColumnDefinition column in libraryIdentity.GetListFields())
                                 {
                                     try
                                     {
@@ -115,7 +115,7 @@ namespace ListExport
                         case MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined:
                             try
                             {
-                                foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.GetListFields())
+                                foreach (RemoteSiteModel.ColumnDefinition column in libraryIdentity.GetListFields())
                                 {
                                     try
                                     {
@@ -177,7 +177,7 @@ namespace ListExport
                                             // in the lookup, so readers of ColumnLookup must allow
                                             // for null.
                                             ut.Add(columnName, null);
-                                            foreach (__n9571a7e38acef1757c493517.ColumnDefinition column in libraryIdentity.GetListFields())
+                                            foreach (RemoteSiteModel.ColumnDefinition column in libraryIdentity.GetListFields())
                                             {
                                                 try
                                                 {
@@ -262,12 +262,12 @@ namespace ListExport
             }
         }
 
-        public __n9571a7e38acef1757c493517.ExportContext Source
+        public RemoteSiteModel.ExportContext Source
         {
             get { return libraryIdentity; }
         }
 
-        public System.Collections.ObjectModel.ReadOnlyCollection<__n9571a7e38acef1757c493517.ColumnDefinition> Columns
+        public System.Collections.ObjectModel.ReadOnlyCollection<RemoteSiteModel.ColumnDefinition> Columns
         {
             get { 
                 // A read-only wrapper over the live list, so it reflects later changes made
@@ -276,14 +276,14 @@ namespace ListExport
             }
         }
 
-        public List<__n9571a7e38acef1757c493517.ColumnDefinition> ColumnList
+        public List<RemoteSiteModel.ColumnDefinition> ColumnList
         {
             get { 
                 return uu;
             }
         }
 
-        public Dictionary<string, __n9571a7e38acef1757c493517.ColumnDefinition> ColumnLookup
+        public Dictionary<string, RemoteSiteModel.ColumnDefinition> ColumnLookup
         {
             get { return ut; }
         }

@@ -174,7 +174,7 @@ namespace ListExport
         {
             FieldSpec fieldSpec = null;
 
-            __n9571a7e38acef1757c493517.ColumnDefinition column = null;
+            RemoteSiteModel.ColumnDefinition column = null;
             OleDbCommand dbCommand = null;
             string str = null;
             bool flag = false;
@@ -245,7 +245,7 @@ namespace ListExport
                     while (en.MoveNext())
                     {
 
-                        column = ((__n9571a7e38acef1757c493517.ColumnDefinition)en.Current);
+                        column = ((RemoteSiteModel.ColumnDefinition)en.Current);
                         string metadataColumnName2 = this.NPFtOZ(this.alternateHeaders, column.BYp5WZ());
                                 
                         if (string.IsNullOrEmpty(metadataColumnName2))

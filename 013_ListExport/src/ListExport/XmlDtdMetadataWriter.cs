@@ -7,7 +7,7 @@ using System.Text;
 using System.Threading.Tasks;
 using System.Xml;
 using System.Xml.XPath;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using CryptoHelper;
 using Diagnostics;
 using FileSystemHelpers;

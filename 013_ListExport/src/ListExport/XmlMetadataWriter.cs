@@ -4,7 +4,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Text;
 using System.Xml;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using CryptoHelper;
 using Diagnostics;
 using FileSystemHelpers;

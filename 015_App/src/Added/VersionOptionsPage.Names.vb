@@ -88,7 +88,7 @@ Namespace Pelvera.SPListX.UIManagement.Controls
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     ''' <summary>The version page's version parser: the file options page's (Utilities.VersionParser).</summary>
     Friend NotInheritable Class VersionParser

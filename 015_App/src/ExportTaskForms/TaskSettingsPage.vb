@@ -4,7 +4,7 @@ Imports System.Net
 Imports System.Windows.Forms
 Imports App.ImportOptions
 Imports App.Strings
-Imports __n9571a7e38acef1757c493517
+Imports RemoteSiteModel
 
 
 Namespace ExportTaskForms

@@ -1,7 +1,7 @@
 // 032's field and RemoteObjectModel's list field under the names TaskRunnerCore.SpecificValues and .PersistMetadata read them by. Missing from
 // the first commit.
 using Pelvera.SharePoint.Remoting;
-using ListField = __n9571a7e38acef1757c493517.RemoteListField;
+using ListField = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting
 {

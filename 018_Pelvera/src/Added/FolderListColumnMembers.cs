@@ -67,10 +67,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// list cache, gets its default). The one model reads columns from SharePoint only; no source header stands
         /// behind them, so it is empty.
         /// </summary>
-        public static string SourceColumnHeader(this __n9571a7e38acef1757c493517.RemoteListField remoteField) => string.Empty;
+        public static string SourceColumnHeader(this RemoteSiteModel.RemoteListField remoteField) => string.Empty;
 
         /// <summary>The internal name of the source column that fills this column (.CreateSiteAndFolders): the list cache registers the
         /// destination column itself under its own internal name.</summary>
-        public static string SourceInternalColumnName(this __n9571a7e38acef1757c493517.RemoteListField remoteField) => remoteField.Field.InternalName;
+        public static string SourceInternalColumnName(this RemoteSiteModel.RemoteListField remoteField) => remoteField.Field.InternalName;
     }
 }

@@ -75,7 +75,7 @@ namespace Pelvera.XPlica.Exporting
             }
 
             /// <summary>The list's fields as the metadata rules read them (RemoteObjectModel's fields of the list).</summary>
-            public __n9571a7e38acef1757c493517.RemoteFieldCollection MetadataFields => list.GetListFields();
+            public RemoteSiteModel.RemoteFieldCollection MetadataFields => list.GetListFields();
 
             /// <summary>The files of the list's root folder.</summary>
             public SPFileCollection SPFiles => list.List.Root.Files;

@@ -8,8 +8,8 @@ using System.Collections.Specialized;
 using System.Data;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Model;
-using IContentTypeField = __n9571a7e38acef1757c493517.RemoteListField;
-using ISourceList = __n9571a7e38acef1757c493517.SiteList;
+using IContentTypeField = RemoteSiteModel.RemoteListField;
+using ISourceList = RemoteSiteModel.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -10,7 +10,7 @@ using System;
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
 using Csom = Microsoft.SharePoint.Client;
-using CachedField = __n9571a7e38acef1757c493517.RemoteListField;
+using CachedField = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -7,7 +7,7 @@
 using System;
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
-using ListField = __n9571a7e38acef1757c493517.RemoteListField;
+using ListField = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting
 {

@@ -100,7 +100,7 @@ namespace Pelvera.XPlica.Exporting
 
     internal static class RemoteFieldMembers
     {
-        extension(__n9571a7e38acef1757c493517.RemoteListField remoteField)
+        extension(RemoteSiteModel.RemoteListField remoteField)
         {
             /// <summary>The regional settings the field's values are read with: its list's locale, calendar and time zone.</summary>
             public SPList RegionalSettings => remoteField.Field.ParentList;
@@ -114,9 +114,9 @@ namespace Pelvera.XPlica.Exporting
         }
 
         // The field as .CreateSiteAndFolders reads a list's column settings.
-        public static bool isRequired(this __n9571a7e38acef1757c493517.RemoteListField remoteField) => remoteField.Field.Required;
+        public static bool isRequired(this RemoteSiteModel.RemoteListField remoteField) => remoteField.Field.Required;
         /// <summary>The column's header (its display name).</summary>
-        public static string ExportSettingsColumnHeader(this __n9571a7e38acef1757c493517.RemoteListField remoteField) => remoteField.Field.DisplayName;
+        public static string ExportSettingsColumnHeader(this RemoteSiteModel.RemoteListField remoteField) => remoteField.Field.DisplayName;
     }
 
     internal static class SPFieldCollectionMembers

@@ -13,7 +13,7 @@ using System.Data;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Schema;
-using IContentTypeField = __n9571a7e38acef1757c493517.RemoteListField;
+using IContentTypeField = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

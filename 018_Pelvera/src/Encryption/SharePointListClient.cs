@@ -11,7 +11,7 @@ using System.Xml;
 using App.Migration;
 using AuthModels;
 using Logging;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 
 using XPlicaListManagement14 = Pelvera.XPlica.Exporting.XPlicaListManagement14;

@@ -3,9 +3,9 @@
 ' - WizardViews.BackgroundTaskRunner / TaskEventArgs: 027's WizardViews.BackgroundTask (017's ProcessStatusUpdater) and its
 '   ProgressEventArgs, with the start event under the name the page handles;
 ' - __n8831e52a606fea458d2c00e5.WebConnection: 027's ConnectionTypes.ClientConnection (032's
-'   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.ConnectedSiteInfo
+'   HttpRequestManager), whose connect hands out the connected web as RemoteSiteModel.ConnectedSiteInfo
 '   (027's ConnectionTypes.SiteItemInfo: its URL, Dispose) with the object found at a URL and the server's version;
-'   a site that can't be opened is __n9571a7e38acef1757c493517.SiteOpenException;
+'   a site that can't be opened is RemoteSiteModel.SiteOpenException;
 ' - ListUpdaterEngine.__nc9da59e6f92725ceed51187c: whether a site opens through a connection;
 ' - ExportTaskViews.TaskWizardState: the export-task wizard's navigator holding the task, site and lists its pages
 '   share (the wizard whose views it orders stands in no file: MustInherit);
@@ -20,8 +20,8 @@ Imports System.Net
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
-Imports RemoteSite = __n9571a7e38acef1757c493517.ConnectedSiteInfo
-Imports RemoteListItem = __n9571a7e38acef1757c493517.SiteList
+Imports RemoteSite = RemoteSiteModel.ConnectedSiteInfo
+Imports RemoteListItem = RemoteSiteModel.SiteList
 Imports UpdatingTaskSettings = Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
 
 Namespace WizardViews
@@ -72,16 +72,16 @@ Namespace __n8831e52a606fea458d2c00e5
             Try
                 web = Connect(url, fileUrl)
             Catch ex As Exception
-                Throw New __n9571a7e38acef1757c493517.SiteOpenException(ex.Message, ex)
+                Throw New RemoteSiteModel.SiteOpenException(ex.Message, ex)
             End Try
-            If web Is Nothing Then Throw New __n9571a7e38acef1757c493517.SiteOpenException(url, Nothing)
+            If web Is Nothing Then Throw New RemoteSiteModel.SiteOpenException(url, Nothing)
             Return New RemoteSite(web, Me)
         End Function
     End Class
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     ''' <summary>A connected web (027's SiteItemInfo): the objects at its URLs and its server's version.</summary>
     Public Class ConnectedSiteInfo

@@ -25,7 +25,7 @@ Public Class RecordSearchForm
     Private selectedFieldValue As String = String.Empty
     Private selectedEncodedKey As String = String.Empty
 
-    Public Sub New(ByVal serializedDocumentId As String, ByVal connector As __n8831e52a606fea458d2c00e5.SiteConnector, ByVal fieldMap As __n9571a7e38acef1757c493517.FieldMapping)
+    Public Sub New(ByVal serializedDocumentId As String, ByVal connector As __n8831e52a606fea458d2c00e5.SiteConnector, ByVal fieldMap As RemoteSiteModel.FieldMapping)
         InitializeComponent()
         ' The count label stays hidden until a search has run.
         MatchedRecordLabel.Visible = False
@@ -101,7 +101,7 @@ Public Class RecordSearchForm
 
         displayName = fieldKey
 
-        For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In _bdcField.GetOwnerList().GetListFields()
+        For Each mapping As RemoteSiteModel.FieldMapping In _bdcField.GetOwnerList().GetListFields()
             If fieldKey.Equals(mapping.GetInternalName()) Then
                 displayName = mapping.GetDisplayName()
                 Exit For

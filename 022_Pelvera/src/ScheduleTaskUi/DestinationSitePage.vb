@@ -9,10 +9,10 @@ Public Class DestinationSitePage
 #Region " Variable Declaration "
 
     Dim settings As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
-    Dim remoteSite As __n9571a7e38acef1757c493517.ConnectedSiteInfo
-    Dim loadedSite As __n9571a7e38acef1757c493517.ConnectedSiteInfo
+    Dim remoteSite As RemoteSiteModel.ConnectedSiteInfo
+    Dim loadedSite As RemoteSiteModel.ConnectedSiteInfo
     Dim siteUrl As String
-    Dim targetList As __n9571a7e38acef1757c493517.SiteList
+    Dim targetList As RemoteSiteModel.SiteList
     Dim browseDialog As New PageDialogs.BrowseDialog
     Dim userName As String
     Dim listNameValue As String
@@ -48,7 +48,7 @@ Public Class DestinationSitePage
 #Region "Static Variables"
     Dim objectType As RemoteObjectType = Nothing
     Dim remoteObject As Object = Nothing
-    Dim selectedList As __n9571a7e38acef1757c493517.SiteList = Nothing
+    Dim selectedList As RemoteSiteModel.SiteList = Nothing
     Dim libraryUrlBuffer As New System.Text.StringBuilder
     Dim isConnected As Boolean = False
     Dim metadataView As DataView = Nothing
@@ -82,7 +82,7 @@ Public Class DestinationSitePage
         End Get
     End Property
 
-    Public ReadOnly Property SiteClient() As __n9571a7e38acef1757c493517.ConnectedSiteInfo
+    Public ReadOnly Property SiteClient() As RemoteSiteModel.ConnectedSiteInfo
         Get
             Return Me.remoteSite
         End Get
@@ -409,7 +409,7 @@ Public Class DestinationSitePage
 
             End If
 
-        Catch ex As __n9571a7e38acef1757c493517.SiteOpenException
+        Catch ex As RemoteSiteModel.SiteOpenException
             If ex.InnerException IsNot Nothing Then
                 ' A SOAP fault reports its detail text; other wrapped errors report the inner
                 ' message.

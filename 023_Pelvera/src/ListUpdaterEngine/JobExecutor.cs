@@ -10,11 +10,11 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace ListUpdaterEngine
 {
-    using FolderItem = __n9571a7e38acef1757c493517.LibraryFolder;
-    using FieldDefinition = __n9571a7e38acef1757c493517.RemoteListField;
-    using DocumentItem = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
-    using ContentItem = __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
-    using ContentTypeDefinition = __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2;
+    using FolderItem = RemoteSiteModel.LibraryFolder;
+    using FieldDefinition = RemoteSiteModel.RemoteListField;
+    using DocumentItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+    using ContentItem = RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
+    using ContentTypeDefinition = RemoteSiteModel.__n7ee1a7871327b337b99ac1f2;
     using LoginNameParser = __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca;
     using JobExecutorAllList = d;
     using IJobExecution = __nd696e69bc17857f94b8e2375.C0mct;

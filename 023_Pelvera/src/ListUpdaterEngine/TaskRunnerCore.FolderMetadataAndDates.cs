@@ -17,7 +17,7 @@ namespace ListUpdaterEngine
 		/// columns of two further types. Each step appends its errors to MetadataValidationMessage and raises ubryP,
 		/// so errors from earlier steps are kept rather than replaced.
 		/// </summary>
-		private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.LibraryFolder e)
+		private void ApplyFolderMetadata(RemoteSiteModel.LibraryFolder e)
 		{
 			DataRow[] array = null;
 			// Only the first matching row is used from here on; any other matches for the same
@@ -274,7 +274,7 @@ namespace ListUpdaterEngine
 			array = null;
 		}
 
-		private void CheckRequiredAttributes(__n9571a7e38acef1757c493517.LibraryFolder e)
+		private void CheckRequiredAttributes(RemoteSiteModel.LibraryFolder e)
 		{
 			// Ends the accumulated error text with a separator before adding required-column
 			// errors.
@@ -286,7 +286,7 @@ namespace ListUpdaterEngine
 			{
 				if (gu != null)
 				{
-					foreach (__n9571a7e38acef1757c493517.RemoteListField value in (CollectionBase)gr.GetListFields())
+					foreach (RemoteSiteModel.RemoteListField value in (CollectionBase)gr.GetListFields())
 					{
 						// An attribute counts as missing only if it is required, belongs to gu's
 						// set, has no default, is not already mapped in gs.bbn and its value on
@@ -319,7 +319,7 @@ namespace ListUpdaterEngine
 		/// Returns true when the attribute value is null, empty, or cannot be read; a failed lookup
 		/// counts as empty so the column is reported as missing.
 		/// </summary>
-		private bool IsAttributeValueEmpty(__n9571a7e38acef1757c493517.LibraryFolder e, string h)
+		private bool IsAttributeValueEmpty(RemoteSiteModel.LibraryFolder e, string h)
 		{
 			bool result = true;
 			try
@@ -339,7 +339,7 @@ namespace ListUpdaterEngine
 		/// set by ApplyFolderMetadata. Returns false when the item should be skipped because a rule
 		/// failed, an error occurred, or a required value is missing.
 		/// </summary>
-		private bool mt(__n9571a7e38acef1757c493517.LibraryFolder e)
+		private bool mt(RemoteSiteModel.LibraryFolder e)
 		{
 			mr();
 			ng(e);
@@ -483,7 +483,7 @@ namespace ListUpdaterEngine
 			return true;
 		}
 
-		private string mm(__n9571a7e38acef1757c493517.LibraryFolder e, __n9571a7e38acef1757c493517.RemoteListField h, string @as, out string by)
+		private string mm(RemoteSiteModel.LibraryFolder e, RemoteSiteModel.RemoteListField h, string @as, out string by)
 		{
 			string text = string.Empty;
 			string result = string.Empty;
@@ -540,7 +540,7 @@ namespace ListUpdaterEngine
 		/// If the preliminary check CheckServiceStatusForSystemDate returns text, it is reported as a warning and the option
 		/// switch is skipped.
 		/// </summary>
-		private void ApplyFolderDateMetadata(__n9571a7e38acef1757c493517.LibraryFolder e)
+		private void ApplyFolderDateMetadata(RemoteSiteModel.LibraryFolder e)
 		{
 			if (gn.Metadata.ImportFolderCreatedDate)
 			{
@@ -708,7 +708,7 @@ namespace ListUpdaterEngine
 					// as Unspecified and a rule date as Utc; gr is always left in Utc.
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						__n9571a7e38acef1757c493517.RemoteListField attribute = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.acb());
+						RemoteSiteModel.RemoteListField attribute = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.acb());
 						if (hr.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
@@ -886,7 +886,7 @@ namespace ListUpdaterEngine
 					}
 					if (e.GetWeb().__n3bb7b983834f2523ff7a01f9())
 					{
-						__n9571a7e38acef1757c493517.RemoteListField attribute2 = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.Р());
+						RemoteSiteModel.RemoteListField attribute2 = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.Р());
 						if (ht.CompareTo(DateTime.MinValue) == 0)
 						{
 							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);

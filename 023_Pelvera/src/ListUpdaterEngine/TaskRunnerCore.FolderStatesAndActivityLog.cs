@@ -33,7 +33,7 @@ namespace ListUpdaterEngine
         /// </summary>
         /// <param name="exportSource">The export file/folder properties</param>
         /// <returns>A boolean value indicating whether to proceed with the update or not.</returns>
-        private bool UpdateExportedFolderMetadata(__n9571a7e38acef1757c493517.LibraryFolder exportSource)
+        private bool UpdateExportedFolderMetadata(RemoteSiteModel.LibraryFolder exportSource)
         {
             // The return value is always true on every path here; callers treat it as "proceed
             // with the default update".
@@ -284,13 +284,13 @@ namespace ListUpdaterEngine
         /// <param name="bExportSuccessful">bExportSuccessful</param>
         /// <param name="exportSource">exportSource</param>
         /// <returns></returns>
-        private string GetContentApprovalState(bool bExportSuccessful, __n9571a7e38acef1757c493517.SiteList exportSource)
+        private string GetContentApprovalState(bool bExportSuccessful, RemoteSiteModel.SiteList exportSource)
         {
             // Returns "Approved" or "Rejected" when approval status import applies, an empty
             // string when it does not, and "Failed" if an exception occurs.
             string _sResult = string.Empty;
             bool _bExportSuccessful = false;
-            __n9571a7e38acef1757c493517.SiteList _exportFile = null;
+            RemoteSiteModel.SiteList _exportFile = null;
             try
             {
                 _exportFile = exportSource;
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
         /// This method is used to update the meta data for the given File/Folder item.
         /// </summary>
         /// <param name="exportSource">The export file/folder properties</param>
-        private void UpdateFolderItemMetadata(__n9571a7e38acef1757c493517.LibraryFolder exportSource)
+        private void UpdateFolderItemMetadata(RemoteSiteModel.LibraryFolder exportSource)
         {
             try
             {
@@ -1033,14 +1033,14 @@ namespace ListUpdaterEngine
                     // previous item.
                     jo = string.Empty;  // reset server file url
                     jp = string.Empty;  // reset export URL
-                    __n9571a7e38acef1757c493517.LibraryFolder _exportFile;
-                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b _exportFolder;
+                    RemoteSiteModel.LibraryFolder _exportFile;
+                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b _exportFolder;
 
                     // The exact type is compared, so a subclass of either type matches neither
                     // branch and both URLs stay empty.
-                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(exportObject.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(exportObject.GetType()))
                     {
-                        _exportFile = exportObject as __n9571a7e38acef1757c493517.LibraryFolder;
+                        _exportFile = exportObject as RemoteSiteModel.LibraryFolder;
                         // When the file equals gr's own item, the values come from gr, and jn is
                         // set only in this branch.
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
@@ -1065,9 +1065,9 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    else if(typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
+                    else if(typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
                     {
-                        _exportFolder = exportObject as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                        _exportFolder = exportObject as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
                         jo = _exportFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
                         if (string.IsNullOrEmpty(gy.Trim()) == false)
                         {

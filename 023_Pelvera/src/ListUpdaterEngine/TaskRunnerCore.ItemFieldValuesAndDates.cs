@@ -15,13 +15,13 @@ namespace ListUpdaterEngine
         /// bbj by useSecondaryColumns. It returns an empty string when nothing was produced or when
         /// the whole pass failed, and hasErrors reports field errors collected by CheckRequiredValue.
         /// </summary>
-        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
 
             hasErrors = false;
-            __n9571a7e38acef1757c493517.RemoteListField field = null;
-            List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
 
             try
             {
@@ -139,12 +139,12 @@ namespace ListUpdaterEngine
         /// ';'-separated name through the user template and then, when the lookup fails, through
         /// the domain template.
         /// </summary>
-        private string BuildUserFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildUserFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             StringBuilder values = new StringBuilder();
             hasErrors = false;
-            __n9571a7e38acef1757c493517.RemoteListField field = null;
-            List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
             try
             {
                 // Same Local setting as in BuildFieldValues. Here no finally block restores Utc.
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
         /// Errors and fallback notes go to RHTEP/hk for created and ir/hl for modified. hn is
         /// cleared before each part.
         /// </summary>
-        private void UpdateSystemDates(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        private void UpdateSystemDates(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             if (gn.Metadata.ImportFileCreatedDate)
             {
@@ -511,7 +511,7 @@ namespace ListUpdaterEngine
                     // and flags set above are recorded either way.
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField createdField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.acb());
+                        RemoteSiteModel.RemoteListField createdField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.acb());
                         // Equality with DateTime.MinValue is what picks the branch. When createdDateUtc
                         // still holds the value derived from baseDate, the computed createdDate is
                         // written with Unspecified kind. When it holds the item's own value from
@@ -677,7 +677,7 @@ namespace ListUpdaterEngine
 
                     if (item.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField modifiedField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.Р());
+                        RemoteSiteModel.RemoteListField modifiedField = gr.GetListFields().__ne4c57ab5376b93f4b1464415(b.y.Р());
                         // hq equal to MinValue writes the computed hp with Unspecified kind.
                         // Otherwise the item's own modified date is written as UTC.
                         if (hq.CompareTo(DateTime.MinValue) == 0)

@@ -225,10 +225,10 @@ namespace ListUpdaterEngine
 
         private bool bav { get { return false; } }
 
-        private __n9571a7e38acef1757c493517.SiteList wcqjtZ(string fileName, __n8831e52a606fea458d2c00e5.WebConnection connection, ref string errormessage)
+        private RemoteSiteModel.SiteList wcqjtZ(string fileName, __n8831e52a606fea458d2c00e5.WebConnection connection, ref string errormessage)
         {
-            __n9571a7e38acef1757c493517.ConnectedSiteInfo reader = null;
-            __n9571a7e38acef1757c493517.SiteList document = null;
+            RemoteSiteModel.ConnectedSiteInfo reader = null;
+            RemoteSiteModel.SiteList document = null;
             string error = "";
             try
             {
@@ -385,7 +385,7 @@ namespace ListUpdaterEngine
                 {
                     // A failure on one value is logged and skipped, so the remaining values are
                     // still processed.
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField value in gs.bbo)
+                    foreach (RemoteSiteModel.RemoteListField value in gs.bbo)
                     {
                         try
                         {

@@ -854,7 +854,7 @@ namespace ListUpdaterEngine
                                 tmpFileDirectory = tmpFileDirectory.Substring(0, tmpFileDirectory.LastIndexOf(b.y.µ()));
                             }
 
-                            __n9571a7e38acef1757c493517.LibraryFolder newList = gr.Ifpm9(tmpFileDirectory);
+                            RemoteSiteModel.LibraryFolder newList = gr.Ifpm9(tmpFileDirectory);
                             // A missing folder is only created when the CreateUnavailableFolders
                             // option is on. If ky cannot create it, the row gets -2 and the handle
                             // is disposed before the loop moves on.
@@ -979,14 +979,14 @@ namespace ListUpdaterEngine
         /// comparison does not trim fieldName. Returns the first match, or null when none matches
         /// or the lookup throws.
         /// </summary>
-        private __n9571a7e38acef1757c493517.RemoteListField kt(string fieldName)
+        private RemoteSiteModel.RemoteListField kt(string fieldName)
         {
-            __n9571a7e38acef1757c493517.RemoteListField foundField = null;
+            RemoteSiteModel.RemoteListField foundField = null;
             try
             {
                 if (gr != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in gr.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField field in gr.GetListFields())
                     {
                         try
                         {

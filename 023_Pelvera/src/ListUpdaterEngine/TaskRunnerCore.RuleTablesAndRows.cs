@@ -230,7 +230,7 @@ namespace ListUpdaterEngine
             {
                 if (RuleConditionTable != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                     {
                         if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                         {
@@ -321,7 +321,7 @@ namespace ListUpdaterEngine
                     {
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                             {
                                 // Rules are matched to columns by display name. The built text
                                 // points at the suffixed internal name, which is the column PrepareCustomMetadataRuleTableStructure
@@ -732,7 +732,7 @@ namespace ListUpdaterEngine
         /// Fills the suffixed import columns from the source record, converting each value to its
         /// column type. FillRuleRow is the same logic for a live row, with an added null check.
         /// </summary>
-        private void kq(__n9571a7e38acef1757c493517.LibraryFolder sqlColumn)
+        private void kq(RemoteSiteModel.LibraryFolder sqlColumn)
         {
             DateTime dtVal = DateTime.MinValue;
 
@@ -749,7 +749,7 @@ namespace ListUpdaterEngine
                         }
 
                         #region
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                         {
                             if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                             {
@@ -832,7 +832,7 @@ namespace ListUpdaterEngine
             #endregion Fill Row
         }
 
-        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b liveRow)
+        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b liveRow)
         {
             DateTime dtVal = DateTime.MinValue;
 
@@ -854,7 +854,7 @@ namespace ListUpdaterEngine
                         if (liveRow.GetListItemProperties() != null)
                         {
                             #region
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField code in gr.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField code in gr.GetListFields())
                             {
                                 if (code.q4CKF() && code.GetInternalName() != b.y.Г())
                                 {

@@ -21,7 +21,7 @@ namespace ListUpdaterEngine
     public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {
 
-		private string BuildWhereClause(__n9571a7e38acef1757c493517.RemoteListField field, string value, ref a.qrUBcZ condition, ref a.c combined)
+		private string BuildWhereClause(RemoteSiteModel.RemoteListField field, string value, ref a.qrUBcZ condition, ref a.c combined)
 		{
 			string fieldName = field.GetInternalName();
 			// BuildWhereClause keeps a running filter across calls through its ref parameters: the
@@ -407,7 +407,7 @@ namespace ListUpdaterEngine
 			this.MetadataValidationMessage = "";
 			this.el = "";
 			this.en = null;
-			this.go = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+			this.go = new List<RemoteSiteModel.RemoteListField>();
 			// The default approval status is Pending, or Draft when the gp check passes.
 			// ApplyItemMetadata can later override this.
 			this.eo = SPContentApprovalStatusType.Pending;
@@ -425,7 +425,7 @@ namespace ListUpdaterEngine
 		/// fails the check below, or an exception part way through, still leaves defined values
 		/// (for example, dates set to now and empty strings).
 		/// </summary>
-		private void LoadFileProperties(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private void LoadFileProperties(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			this.y0wycZ = string.Empty;
 			this.dk = 0.0;
@@ -497,7 +497,7 @@ namespace ListUpdaterEngine
 		/// Messages from each step are appended to MetadataValidationMessage, and ubryP latches true once any message
 		/// exists.
 		/// </summary>
-		private void ApplyItemMetadata(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string itemKey)
+		private void ApplyItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string itemKey)
 		{
 			DataRow[] rows = null;
 			string extraColumnsResult = string.Empty;
@@ -762,7 +762,7 @@ namespace ListUpdaterEngine
 		/// field to MetadataValidationMessage and setting dd. Fields are skipped when they fail q4CKF, when their name
 		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in gq.ayi.
 		/// </summary>
-		private void CheckRequiredFields(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private void CheckRequiredFields(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			// The existing message is terminated with aag before any required-field messages are
 			// appended after it.
@@ -774,7 +774,7 @@ namespace ListUpdaterEngine
 			{
 				try
 				{
-					foreach (__n9571a7e38acef1757c493517.RemoteListField field in this.gp.GetListFields())
+					foreach (RemoteSiteModel.RemoteListField field in this.gp.GetListFields())
 					{
 						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.GetInternalName()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.GetInternalName()))
 						{
@@ -805,7 +805,7 @@ namespace ListUpdaterEngine
 		/// Treats null, an empty string, and any failure to read the value as empty. A read error
 		/// therefore makes the field count as missing instead of aborting the check.
 		/// </summary>
-		private bool IsFieldValueEmpty(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string fieldName)
+		private bool IsFieldValueEmpty(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string fieldName)
 		{
 			bool isEmpty = true;
 			try

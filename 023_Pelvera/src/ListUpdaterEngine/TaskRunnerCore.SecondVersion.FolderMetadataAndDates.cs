@@ -11,7 +11,7 @@ namespace ListUpdaterEngine
         /// dates, authors, approval status and mapped columns in that order. Nothing past the row
         /// lookup runs when the pending action is Delete.
         /// </summary>
-        private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.LibraryFolder e)
+        private void ApplyFolderMetadata(RemoteSiteModel.LibraryFolder e)
         {
             System.Data.DataRow[] matchingRows = null;
             // Only the first matching row is used later; extra rows with the same key are ignored.
@@ -314,7 +314,7 @@ namespace ListUpdaterEngine
         /// Adds a message for each required mapped column that has no value on the item, and sets
         /// dd so the caller can reject the item.
         /// </summary>
-        private void ValidateRequiredColumns(__n9571a7e38acef1757c493517.LibraryFolder e)
+        private void ValidateRequiredColumns(RemoteSiteModel.LibraryFolder e)
         {
             // Terminates any earlier message before more text is added, so each entry stays
             // separate.
@@ -327,7 +327,7 @@ namespace ListUpdaterEngine
             {
                 if ((this.gs != null))
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField mappedColumn in this.gp.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField mappedColumn in this.gp.GetListFields())
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
                         // listed in gs, GetDefaultValue() is empty, and it is not already a value in
@@ -371,7 +371,7 @@ namespace ListUpdaterEngine
         /// Returns true when the field is missing, null, or converts to an empty string. It also
         /// returns true when reading the field throws, so an unreadable field counts as empty.
         /// </summary>
-        private System.Boolean IsFieldValueEmpty(__n9571a7e38acef1757c493517.LibraryFolder e, System.String fieldName)
+        private System.Boolean IsFieldValueEmpty(RemoteSiteModel.LibraryFolder e, System.String fieldName)
         {
             System.Boolean isEmpty = true;
             try
@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
         /// Runs the whole preparation for one folder item. Returns false when the item must be
         /// skipped; the skip paths call WriteItemResult and eaBt before returning.
         /// </summary>
-        private System.Boolean PrepareFolderItem(__n9571a7e38acef1757c493517.LibraryFolder e)
+        private System.Boolean PrepareFolderItem(RemoteSiteModel.LibraryFolder e)
         {
             this.io();
             this.je(e);
@@ -562,7 +562,7 @@ namespace ListUpdaterEngine
         /// Converts value for the column by its type. If anything throws, the exception message is
         /// returned as the result, so callers cannot tell an error from a real value.
         /// </summary>
-        private System.String ConvertColumnValue(__n9571a7e38acef1757c493517.LibraryFolder e, __n9571a7e38acef1757c493517.RemoteListField column, System.String value, out System.String importedColumnType)
+        private System.String ConvertColumnValue(RemoteSiteModel.LibraryFolder e, RemoteSiteModel.RemoteListField column, System.String value, out System.String importedColumnType)
         {
             System.String columnTypeText = string.Empty;
             System.String result = string.Empty;
@@ -627,7 +627,7 @@ namespace ListUpdaterEngine
         /// option: now, a manual value, a row column, or a field on e. Each error is stored as a
         /// message with its own flag.
         /// </summary>
-        private void SetFolderDates(__n9571a7e38acef1757c493517.LibraryFolder e)
+        private void SetFolderDates(RemoteSiteModel.LibraryFolder e)
         {
             if ((this.gl.Metadata.ImportFolderCreatedDate == true))
             {
@@ -786,7 +786,7 @@ namespace ListUpdaterEngine
                     // is then reset to Utc. A field value is written as Utc.
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField createdColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ahl());
+                        RemoteSiteModel.RemoteListField createdColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ahl());
                         if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
@@ -947,7 +947,7 @@ namespace ListUpdaterEngine
                     }
                     if ((e.GetWeb().__n3bb7b983834f2523ff7a01f9() == true))
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField modifiedColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ua());
+                        RemoteSiteModel.RemoteListField modifiedColumn = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.ua());
                         if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
                         {
                             this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);

@@ -10,7 +10,7 @@ namespace ListUpdaterEngine
         /// user mapping, then a domain mapping. Each later step runs only while an error is still
         /// pending and no fallback has been accepted.
         /// </summary>
-        private void UpdateSystemUsers(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b itemUpdate)
+        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate)
         {
             // The creator and modifier blocks are independent. Either can run without the other,
             // and each resets its own flags and messages before it starts.
@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                     // positive.
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField authorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ί());
+                        RemoteSiteModel.RemoteListField authorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
                         // createdById > 0, as in the editor block below.
                         if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
@@ -392,7 +392,7 @@ namespace ListUpdaterEngine
                     }
                     if (itemUpdate.GetWeb().__n3bb7b983834f2523ff7a01f9())
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField editorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
+                        RemoteSiteModel.RemoteListField editorField = this.gp.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
                         // As for the author field, the editor is written only for a strictly
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)
@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
         /// and df marks a failure. Exceptions are logged and swallowed, which leaves el as it
         /// stood.
         /// </summary>
-        private void UpdateContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b itemUpdate, bool isFolder)
+        private void UpdateContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, bool isFolder)
         {
             string contentTypeName = "";
             this.dj = false;
@@ -578,7 +578,7 @@ namespace ListUpdaterEngine
         /// writes its identifying values to the item. Returns an error message, or an empty string
         /// on success, when the name is null, or after an exception.
         /// </summary>
-        private string ApplyContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b itemUpdate, string contentTypeName, bool isFolder)
+        private string ApplyContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b itemUpdate, string contentTypeName, bool isFolder)
         {
             string error = "";
             string firstValue = "";
@@ -591,7 +591,7 @@ namespace ListUpdaterEngine
                 {
                     if (isFolder)
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -620,7 +620,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in gp.__nbdad10256f4eaa36bf307de3())
                         {
                             if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                             {
@@ -660,7 +660,7 @@ namespace ListUpdaterEngine
         /// Renames the item. A name that contains the forbidden text is rejected and only logged,
         /// and it still returns true. An empty or null name is also a successful no-op.
         /// </summary>
-        private bool ApplyItemName(__n9571a7e38acef1757c493517.LibraryFolder listItem, string name)
+        private bool ApplyItemName(RemoteSiteModel.LibraryFolder listItem, string name)
         {
             bool succeeded = true;
             string errorDetail = string.Empty;
@@ -736,7 +736,7 @@ namespace ListUpdaterEngine
             this.MetadataValidationMessage = "";
             this.el = "";
             this.en = null;
-            this.go = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            this.go = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             eo = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
             ep = "";
             approvalStatusError = "";
@@ -745,7 +745,7 @@ namespace ListUpdaterEngine
         /// Reads dates, paths and the two user names from a list item. The defaults set first
         /// remain when the item check fails or an exception is logged.
         /// </summary>
-        private void ReadItemProperties(__n9571a7e38acef1757c493517.LibraryFolder listItem)
+        private void ReadItemProperties(RemoteSiteModel.LibraryFolder listItem)
         {
             this.itemCreatedDate = System.DateTime.Now;
             this.dr = System.DateTime.MinValue;

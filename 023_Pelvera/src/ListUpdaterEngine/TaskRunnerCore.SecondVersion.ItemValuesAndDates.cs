@@ -15,12 +15,12 @@ namespace ListUpdaterEngine
         /// messages, or an empty string when there are none or the whole pass fails. The row
         /// argument is not read here; each value comes from the mapping's source name passed to ii.
         /// </summary>
-        private string BuildMappedValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
-            __n9571a7e38acef1757c493517.RemoteListField field = null;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            RemoteSiteModel.RemoteListField field = null;
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             System.Collections.Generic.List<DataColumn> columns;
             string sourceColumn;
             string source;
@@ -113,12 +113,12 @@ namespace ListUpdaterEngine
         /// Variant of the field pass that reads values from the row through jy and maps user-type
         /// fields to site accounts. Only columns listed in HCi25 are processed.
         /// </summary>
-        private string ik(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string ik(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
-            __n9571a7e38acef1757c493517.RemoteListField field = null;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            RemoteSiteModel.RemoteListField field = null;
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             MappingColumns defaultMapping = null;
             System.Collections.Generic.List<DataColumn> columns;
             string sourceValue;
@@ -326,19 +326,19 @@ namespace ListUpdaterEngine
         /// check with CheckServiceStatusForSystemDate, pick a value by option, fall back to an alternate on error, record
         /// the error, then write it when the item's check passes.
         /// </summary>
-        private void il(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        private void il(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             string createdText;
             string createdError;
             DateTime minDate;
             string createdFormat;
             string createdSource;
-            __n9571a7e38acef1757c493517.RemoteListField createdField;
+            RemoteSiteModel.RemoteListField createdField;
             string modifiedText;
             string modifiedError;
             string modifiedFormat;
             string modifiedSource;
-            __n9571a7e38acef1757c493517.RemoteListField modifiedField;
+            RemoteSiteModel.RemoteListField modifiedField;
             if (gl.Metadata.ImportFileCreatedDate)
             {
                 createdText = "";

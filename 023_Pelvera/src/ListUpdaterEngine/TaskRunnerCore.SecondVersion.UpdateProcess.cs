@@ -630,7 +630,7 @@ namespace ListUpdaterEngine
                                 {
                                     folderUrl = folderUrl.Substring(0,folderUrl.LastIndexOf("/"));
                                 }
-                                __n9571a7e38acef1757c493517.LibraryFolder folder = gp.Ifpm9(folderUrl);
+                                RemoteSiteModel.LibraryFolder folder = gp.Ifpm9(folderUrl);
                                 if (!folder.__ncaf97de34d89f8a7e0b0c006()) // if not avail then create
                                 {
                                     // When folder creation is off, fl stays null and the row goes
@@ -844,7 +844,7 @@ namespace ListUpdaterEngine
         /// Otherwise returnValue and the kind are left unchanged. It always returns true, even
         /// after an exception.
         /// </summary>
-        private bool ResolveFolderItem(__n9571a7e38acef1757c493517.LibraryFolder folder, ref object returnValue, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType targetObjectType)
+        private bool ResolveFolderItem(RemoteSiteModel.LibraryFolder folder, ref object returnValue, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType targetObjectType)
         {
             try
             {
@@ -875,25 +875,25 @@ namespace ListUpdaterEngine
         {
             Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType = remoteObjectType;
             object result = null;
-		  	__n9571a7e38acef1757c493517.LibraryFolder folder = null;
+		  	RemoteSiteModel.LibraryFolder folder = null;
 
             fj = gv;
 					// A target of any other kind leaves folder null, and the row is then reported
 					// as a missing folder.
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
 					{            
-						__n9571a7e38acef1757c493517.SiteList list = targetResult as __n9571a7e38acef1757c493517.SiteList;	
+						RemoteSiteModel.SiteList list = targetResult as RemoteSiteModel.SiteList;	
 						folder = list.RootFolder();         
                         fi = folder.__na125081a0ea7a5c88b26f709();
 					}
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder )
 					{            
-						folder = targetResult as __n9571a7e38acef1757c493517.LibraryFolder;	
+						folder = targetResult as RemoteSiteModel.LibraryFolder;	
 						fi = folder.__na125081a0ea7a5c88b26f709();
 					}	
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
-						__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;	
+						RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;	
 						folder = item.GetList().RootFolder();					
 					    fi = folder.__na125081a0ea7a5c88b26f709();
             }
@@ -981,7 +981,7 @@ namespace ListUpdaterEngine
         /// </summary>
         private void ApplyUpdateProcess(Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType, object targetResult)
         {
-			__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = null;
+			RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = null;
 		
             try
             {
@@ -989,7 +989,7 @@ namespace ListUpdaterEngine
                 {
                     // For a list, the handler works on the list's root folder from the open site,
                     // not on the object that was passed in.
-                    __n9571a7e38acef1757c493517.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.RootFolder() : (targetResult as __n9571a7e38acef1757c493517.LibraryFolder );
+                    RemoteSiteModel.LibraryFolder folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.RootFolder() : (targetResult as RemoteSiteModel.LibraryFolder );
                     jp( gx,folder,true,true);                        
                     if (folder != null && !object.ReferenceEquals(folder, gc))
                     {
@@ -999,7 +999,7 @@ namespace ListUpdaterEngine
                 }
                 else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem) 
                 {
-                    item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                    item = targetResult as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
                     SLnl6Z(gx,item,gi);                                              
                     
                     if (item != null)

@@ -20,7 +20,7 @@ namespace ListUpdaterEngine
 		/// handler.
 		/// </summary>
 		internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails
-			CreateMissingTermPath(__n9571a7e38acef1757c493517.RemoteListField spWeb, string lookuColumnValue)
+			CreateMissingTermPath(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
 		{
 			Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails termDetails = null;
 			string errorMessage = string.Empty;
@@ -64,7 +64,7 @@ namespace ListUpdaterEngine
 					{
 						// Callers get this specific exception, not the ApplicationException below,
 						// so they can report the offending value by itself.
-						throw new __n9571a7e38acef1757c493517.QqkTi(lookuColumnValue);
+						throw new RemoteSiteModel.QqkTi(lookuColumnValue);
 
 					}
 					// This walks ever longer prefixes to find the deepest existing term. For parts
@@ -137,9 +137,9 @@ namespace ListUpdaterEngine
 		/// Same prefix walk as CreateMissingTermPath, but it works through spWeb. It also carries the parent of
 		/// the last existing term, because the creation call needs both ids.
 		/// </summary>
-		internal static __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 lz(__n9571a7e38acef1757c493517.RemoteListField spWeb, string lookuColumnValue)
+		internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 lz(RemoteSiteModel.RemoteListField spWeb, string lookuColumnValue)
 		{
-			__n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
+			RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
 			string errorMessage = string.Empty;
 			if (spWeb != null)
 			{
@@ -174,7 +174,7 @@ namespace ListUpdaterEngine
 					}
 					if (hasInvalidChars == true)
 					{
-						throw new __n9571a7e38acef1757c493517.QqkTi(lookuColumnValue);
+						throw new RemoteSiteModel.QqkTi(lookuColumnValue);
 
 					}
 					for (int i = 0; i < pathParts.LongLength; i++)
@@ -188,7 +188,7 @@ namespace ListUpdaterEngine
 							// This prefix starts with the separator and has no root, unlike
 							// CreateMissingTermPath.
 							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
-							__n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.GetTermAtPath(currentPath);
+							RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.GetTermAtPath(currentPath);
 							if (existingTerm == null)
 							{
 								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);
@@ -238,7 +238,7 @@ namespace ListUpdaterEngine
 		/// string on any failure.
 		/// </summary>
 		private string
-			ma(__n9571a7e38acef1757c493517.RemoteListField spWeb, string termValue)
+			ma(RemoteSiteModel.RemoteListField spWeb, string termValue)
 		{
 			a.qrUBcZ condition = null;
 			a.d combinedCondition = null;
@@ -272,7 +272,7 @@ namespace ListUpdaterEngine
 		/// refs are updated so a caller can chain further values.
 		/// </summary>
 		private string
-			mb(__n9571a7e38acef1757c493517.RemoteListField spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
+			mb(RemoteSiteModel.RemoteListField spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
 		{
 			string webUrl = spWeb.GetInternalName();
 			string value = termValue;
@@ -656,7 +656,7 @@ namespace ListUpdaterEngine
 
 			iq = "";
 			it = null;
-			gq = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+			gq = new List<RemoteSiteModel.RemoteListField>();
 			// Approval defaults to Pending and becomes Draft only when gr's check is true.
 			iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 
@@ -673,7 +673,7 @@ namespace ListUpdaterEngine
 		/// Loads dates, names and authors from the stored file. If the file check fails or reading
 		/// throws, the dates stay at DateTime.Now and the text fields stay empty.
 		/// </summary>
-		private void ZOFov(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile)
+		private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile)
 		{
 			y0wycZ = string.Empty;
 			ho = 0;
@@ -744,7 +744,7 @@ namespace ListUpdaterEngine
 		/// authors, approval, managed metadata, then dependent lists. Each result is merged into
 		/// MetadataValidationMessage, and ubryP records whether any step reported something.
 		/// </summary>
-		private void mg(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile, string filePath)
+		private void mg(RemoteSiteModel.__n5b65c8d2f999be42dfda165b spFile, string filePath)
 		{
 			DataRow[] rows = null;
 			string dependentListResult = string.Empty;

@@ -10,13 +10,13 @@ namespace ListUpdaterEngine
     /// </summary>
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
-        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
 
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
-            __n9571a7e38acef1757c493517.RemoteListField field;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             string value;
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
             string resultValue = string.Empty;
@@ -220,12 +220,12 @@ namespace ListUpdaterEngine
         /// Writes each mapped field using the mapping's Source text itself as the value, not a cell
         /// from the row. There is no default, user or domain fallback here.
         /// </summary>
-        private string BuildFieldValuesFromMappingSource(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildFieldValuesFromMappingSource(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
-            __n9571a7e38acef1757c493517.RemoteListField field;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             string value, sourceValue, resultValue, error;
             try
             {
@@ -294,12 +294,12 @@ namespace ListUpdaterEngine
         /// Handles only the columns named in HCi25, taking each value from ku. The default, user
         /// and domain fallbacks then run as in BuildFieldValues.
         /// </summary>
-        private string BuildModifiedFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        private string BuildModifiedFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
-            __n9571a7e38acef1757c493517.RemoteListField field;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             Pelvera.DocKIT.Controls.MappingColumns mapping;
             string value, resultValue, error = string.Empty;
             try
@@ -434,32 +434,32 @@ namespace ListUpdaterEngine
         /// Dispatches on the exact runtime type. GetType equality does not match derived types. An
         /// item of any other type is left unchanged, and outputValue stays null.
         /// </summary>
-        private void SetFieldValue(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
+        private void SetFieldValue(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             outputValue = null;
             try
             {
-                if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
+                if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
                 {
-                    __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a typedItem = null;
-                    typedItem = item as __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
+                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a typedItem = null;
+                    typedItem = item as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
                     // The error string returned by ApplyFieldValue is not passed back to the
                     // caller. Only outputValue reaches the caller, and failures inside the call
                     // are logged only.
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
-                else if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(item.GetType()))
+                else if (typeof(RemoteSiteModel.LibraryFolder).Equals(item.GetType()))
                 {
-                    __n9571a7e38acef1757c493517.LibraryFolder typedItem = null;
-                    typedItem = item as __n9571a7e38acef1757c493517.LibraryFolder;
+                    RemoteSiteModel.LibraryFolder typedItem = null;
+                    typedItem = item as RemoteSiteModel.LibraryFolder;
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
-                else if (typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
+                else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
                 {
-                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b typedItem = null;
-                    typedItem = item as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b typedItem = null;
+                    typedItem = item as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
                     this.ApplyFieldValue(typedItem, field, value, out outputValue);
                     typedItem = null;
                 }
@@ -474,7 +474,7 @@ namespace ListUpdaterEngine
         /// conversion error, or the exception message if writing throws. The empty string means
         /// success.
         /// </summary>
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -528,7 +528,7 @@ namespace ListUpdaterEngine
             return error;
         }
 
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.LibraryFolder item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.LibraryFolder item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -577,7 +577,7 @@ namespace ListUpdaterEngine
             return error;
         }
 
-        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string outputValue)
+        private string ApplyFieldValue(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field, string value, out string outputValue)
         {
             string fieldValue = string.Empty;
             string error = string.Empty;
@@ -636,7 +636,7 @@ namespace ListUpdaterEngine
         /// Returns true only for the reference column, and only when the current action says it
         /// must not be written. Every other field returns false and is processed.
         /// </summary>
-        private bool jl(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.RemoteListField field)
+        private bool jl(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -677,13 +677,13 @@ namespace ListUpdaterEngine
         /// Same flow as the BuildFieldValues above, for this item type. useSecondaryColumns selects
         /// fp.awc instead of fp.awb.
         /// </summary>
-        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        private string BuildFieldValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
         {
             var messages = new System.Text.StringBuilder();
             hasErrors = false;
 
-            __n9571a7e38acef1757c493517.RemoteListField field = null;
-            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            RemoteSiteModel.RemoteListField field = null;
+            var processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
             string error = string.Empty;
             try

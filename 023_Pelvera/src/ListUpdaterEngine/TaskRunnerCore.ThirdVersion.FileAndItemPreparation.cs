@@ -4,7 +4,7 @@ using Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
 using Pelvera.DocKIT.AllList.Updating.Model.FileOptions;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using LogAccess;
 
 namespace ListUpdaterEngine

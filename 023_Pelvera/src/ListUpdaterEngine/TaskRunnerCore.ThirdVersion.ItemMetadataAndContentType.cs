@@ -14,7 +14,7 @@ namespace ListUpdaterEngine {
         /// lacks the named column. Errors are only logged, so ev may keep the previous item's
         /// comment.
         /// </summary>
-        private void SetCheckInComment(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a document)
+        private void SetCheckInComment(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document)
         {
             try
             {
@@ -59,12 +59,12 @@ namespace ListUpdaterEngine {
         /// counts every call and hk counts only successful updates. Returns false to stop the
         /// caller when a delete or folder option says this item ends the run.
         /// </summary>
-        private bool ProcessItem(__n9571a7e38acef1757c493517.LibraryFolder item, string itemName, bool updateItem, double progressStep, bool isLibrary)
+        private bool ProcessItem(RemoteSiteModel.LibraryFolder item, string itemName, bool updateItem, double progressStep, bool isLibrary)
         {
             bool success = true;
             string errorMessage;
             string itemUrl = item.__na125081a0ea7a5c88b26f709();
-            __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file = null;
+            RemoteSiteModel.__n5b65c8d2f999be42dfda165b file = null;
             this.gy = u.aiy();
             this.gz = item.__na125081a0ea7a5c88b26f709();
             this.ResultNumber = 0;
@@ -334,7 +334,7 @@ namespace ListUpdaterEngine {
         /// UpdateOrCreate asks the item, and every other action skips it. Null fields, other
         /// columns and exceptions all give false, so the column is then written.
         /// </summary>
-        private bool IsReferenceColumnSkipped(__n9571a7e38acef1757c493517.LibraryFolder item, __n9571a7e38acef1757c493517.RemoteListField field)
+        private bool IsReferenceColumnSkipped(RemoteSiteModel.LibraryFolder item, RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -367,13 +367,13 @@ namespace ListUpdaterEngine {
         /// Fills the item's fields from one source row and returns the collected messages, or an
         /// empty string. changed is set by CheckRequiredValue when any field is written.
         /// </summary>
-        private string UpdateMetadataFromRow(__n9571a7e38acef1757c493517.LibraryFolder item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromRow(RemoteSiteModel.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
-            __n9571a7e38acef1757c493517.RemoteListField field;
+            RemoteSiteModel.RemoteListField field;
             string value;
             string fieldValue;
             string error;
@@ -586,12 +586,12 @@ namespace ListUpdaterEngine {
         /// Outside ua mode every eligible column is handled. In ua mode only columns listed in fn
         /// are handled.
         /// </summary>
-        private string UpdateMetadataFromMapping(__n9571a7e38acef1757c493517.LibraryFolder item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromMapping(RemoteSiteModel.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
-            __n9571a7e38acef1757c493517.RemoteListField field;
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
+            RemoteSiteModel.RemoteListField field;
             string value;
             string sourceValue;
             string fieldValue;
@@ -668,13 +668,13 @@ namespace ListUpdaterEngine {
         /// Fills fields from lookups. Only columns listed in HCi25 are handled, and values come
         /// from ku instead of the raw row cell.
         /// </summary>
-        private string UpdateMetadataFromLookup(__n9571a7e38acef1757c493517.LibraryFolder item, System.Data.DataRow row, out bool changed)
+        private string UpdateMetadataFromLookup(RemoteSiteModel.LibraryFolder item, System.Data.DataRow row, out bool changed)
         {
             System.Text.StringBuilder messages = new System.Text.StringBuilder();
             changed = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            System.Collections.Generic.List<RemoteSiteModel.RemoteListField> processedFields = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             Pelvera.DocKIT.Controls.MappingColumns mapping = null;
-            __n9571a7e38acef1757c493517.RemoteListField field;
+            RemoteSiteModel.RemoteListField field;
             string value;
             string fieldValue;
             string error;
@@ -922,7 +922,7 @@ namespace ListUpdaterEngine {
         /// Returns an empty string on success or when the name is null, and a formatted message
         /// otherwise. Exceptions are logged and also return an empty string.
         /// </summary>
-        private string SetContentType(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a document, string contentTypeName)
+        private string SetContentType(RemoteSiteModel.__n39ffb7a14bf91d51421f087a document, string contentTypeName)
         {
             string message = "";
             string fieldName = "";
@@ -934,7 +934,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {
@@ -972,7 +972,7 @@ namespace ListUpdaterEngine {
         /// For folders, only content types whose Id starts with aij are applied. For files,
         /// only those that do not start with it. A name match of the other kind gives ain or aio.
         /// </summary>
-        private string SetContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
+        private string SetContentType(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
         {
             string message = "";
             string fieldName = "";
@@ -984,7 +984,7 @@ namespace ListUpdaterEngine {
                 {
                     if ((isFolder == true))
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -1004,7 +1004,7 @@ namespace ListUpdaterEngine {
                     }
                     else
                     {
-                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                        foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
                         {
                             if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                             {
@@ -1040,7 +1040,7 @@ namespace ListUpdaterEngine {
         /// For list items, only content types whose Id starts with aij are applied. Other
         /// matches give aik, and an unknown name gives ail.
         /// </summary>
-        private string SetContentType(__n9571a7e38acef1757c493517.LibraryFolder item, string contentTypeName)
+        private string SetContentType(RemoteSiteModel.LibraryFolder item, string contentTypeName)
         {
             string message = "";
             string fieldName = "";
@@ -1050,7 +1050,7 @@ namespace ListUpdaterEngine {
                 this.fw = null;
                 if ((contentTypeName != null))
                 {
-                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
                     {
                         if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
                         {

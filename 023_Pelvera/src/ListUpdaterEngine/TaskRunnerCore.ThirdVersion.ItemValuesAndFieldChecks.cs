@@ -15,12 +15,12 @@ namespace ListUpdaterEngine
         /// than from the row, and returns the collected messages, or an empty string when there are
         /// none. Errors per column are logged and skipped, so one bad column never stops the rest.
         /// </summary>
-        private string BuildMappedValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string BuildMappedValues(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
-            __n9571a7e38acef1757c493517.RemoteListField field = null;
-            List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
             
             try
             {
@@ -121,12 +121,12 @@ namespace ListUpdaterEngine
         /// value is retried first through the user mapping template and then through the domain
         /// mapping template. Only columns named in HCi25 are processed.
         /// </summary>
-        private string jm(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string jm(RemoteSiteModel.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
-            __n9571a7e38acef1757c493517.RemoteListField field = null;
-            List<__n9571a7e38acef1757c493517.RemoteListField> processedFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+            RemoteSiteModel.RemoteListField field = null;
+            List<RemoteSiteModel.RemoteListField> processedFields = new List<RemoteSiteModel.RemoteListField>();
             
             try
             {
@@ -285,7 +285,7 @@ namespace ListUpdaterEngine
         /// field has no allowed-value list, or the builder never grows beyond one character, the
         /// input is returned unchanged.
         /// </summary>
-        private void jo(__n9571a7e38acef1757c493517.RemoteListField field, string value, out string result)
+        private void jo(RemoteSiteModel.RemoteListField field, string value, out string result)
         {
             StringBuilder builder = new StringBuilder();
             bool isMatched = false;
@@ -364,7 +364,7 @@ namespace ListUpdaterEngine
         /// Single-value form of jo. It returns the allowed spelling for a match that differs only
         /// by case, and otherwise the trimmed input. An empty input stays empty.
         /// </summary>
-        private void lV7Qv(__n9571a7e38acef1757c493517.RemoteListField field, string value, out string result)
+        private void lV7Qv(RemoteSiteModel.RemoteListField field, string value, out string result)
         {
             bool isMatched = false;
             
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine
         /// options. Problems go into MetadataValidationMessage through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
-        private void jp(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFile)
+        private void jp(RemoteSiteModel.__n39ffb7a14bf91d51421f087a sourceFile)
         {
             string validationError = "";
             // Validation runs first. Dates are worked out only when it returns an empty string.

@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Copies the field values of the item into the row used for rule evaluation
         /// </summary>
-        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e)
+        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e)
         {
             // Parsed date value; it stays DateTime.MinValue until a date field parses.
             DateTime tempDate = DateTime.MinValue;
@@ -43,7 +43,7 @@ namespace ListUpdaterEngine
                         // is logged instead.
                         if (e.GetListItemProperties() != null)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField f in fq.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField f in fq.GetListFields())
                             {
                                 if (f.q4CKF())
                                 {
@@ -301,15 +301,15 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Finds the library field that matches the given destination field name
         /// </summary>
-        private __n9571a7e38acef1757c493517.RemoteListField lj(string destinationField)
+        private RemoteSiteModel.RemoteListField lj(string destinationField)
         {
-            __n9571a7e38acef1757c493517.RemoteListField cabField = null;
+            RemoteSiteModel.RemoteListField cabField = null;
 
             try
             {
                 if (fq != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField item in fq.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField item in fq.GetListFields())
                     {
                         try
                         {
@@ -764,9 +764,9 @@ namespace ListUpdaterEngine
 
                     // The check uses the exact runtime type, so derived types fall through all
                     // branches and leave the location and name empty.
-                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(e.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(e.GetType()))
                     {
-                        __n9571a7e38acef1757c493517.LibraryFolder sitem = e as __n9571a7e38acef1757c493517.LibraryFolder;
+                        RemoteSiteModel.LibraryFolder sitem = e as RemoteSiteModel.LibraryFolder;
                         // The library's own root item takes its location, name and hd from fq
                         // instead of from item values.
                         if (sitem.Equals(fq.GetRootFolder()))
@@ -793,9 +793,9 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(e.GetType()))
                     {
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a ditem = e as __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a ditem = e as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
 
                         he = ditem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
 
@@ -810,9 +810,9 @@ namespace ListUpdaterEngine
                         }
 
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(e.GetType()))
+                    else if (typeof(RemoteSiteModel.__n5b65c8d2f999be42dfda165b).Equals(e.GetType()))
                     {
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b oitem = e as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b oitem = e as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
 
                         he = oitem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
 
@@ -887,7 +887,7 @@ namespace ListUpdaterEngine
                     // Method IDs in the batch start at 1 and increase only for fields that pass
                     // the check below.
                     int id = 1;
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField fieldItem in e.awe.Keys)
+                    foreach (RemoteSiteModel.RemoteListField fieldItem in e.awe.Keys)
                     {
                         if (fieldItem.__needd011ebe1309f823169751())
                         {
@@ -995,7 +995,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Adds the library to the library settings if it is not available
         /// </summary>
-        private void lu(__n9571a7e38acef1757c493517.SiteList e)
+        private void lu(RemoteSiteModel.SiteList e)
         {
 
             Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow librowItem = null;
@@ -1011,14 +1011,14 @@ namespace ListUpdaterEngine
                         e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
 
                     bool isfirstItem = true;
-                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 rc in e.__nbdad10256f4eaa36bf307de3())
+                    foreach (RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 rc in e.__nbdad10256f4eaa36bf307de3())
                     {
                         // Only the first content type in the library's order is passed true.
                         lOsF0Z.AddContentTypeRow(librowItem, rc.__ne4a280d20f0fb19bff4121a7, isfirstItem);
                         isfirstItem = false;
                     }
 
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in e.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField field in e.GetListFields())
                     {
                         // Only fields that pass q4CKF() are recorded as library columns, which is
                         // the same filter FillRuleRow uses.
@@ -1046,7 +1046,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Adds the export library pair with its associated fields and external content types if it is not available.
         /// </summary>
-        private void FgEbh(__n9571a7e38acef1757c493517.SiteList e)
+        private void FgEbh(RemoteSiteModel.SiteList e)
         {
 
             Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow exLibRow = null;
@@ -1066,7 +1066,7 @@ namespace ListUpdaterEngine
                     {
                         foreach (DataColumn item in fp.FieldsByColumn.Keys)
                         {
-                            __n9571a7e38acef1757c493517.RemoteListField cabitem = null;
+                            RemoteSiteModel.RemoteListField cabitem = null;
                             try
                             {
                                 cabitem = fp.FieldsByColumn[item];

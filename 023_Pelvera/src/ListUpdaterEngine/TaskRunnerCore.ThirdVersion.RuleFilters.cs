@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
             {
                 if (this.RuleConditionTable != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                     {
                         if (field.q4CKF() && field.GetInternalName() != u.xn() && !this.RuleConditionTable.Columns.Contains(field.GetInternalName() + u.xp()))
                         {
@@ -240,7 +240,7 @@ namespace ListUpdaterEngine
                         // already carry an expression are appended to the filter unchanged.
                         if (string.IsNullOrEmpty(rule.InternalRule))
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                             {
                                 // Matching is by display name. The first field that matches is
                                 // used, and the break below ends the search.
@@ -670,7 +670,7 @@ namespace ListUpdaterEngine
         /// column types chosen in AddCustomFieldColumns. This overload and the one below hold the
         /// same logic for two item types.
         /// </summary>
-        private void SetFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        private void SetFieldValues(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
         {
             DateTime dateTime = DateTime.MinValue;
 
@@ -685,7 +685,7 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {
@@ -753,7 +753,7 @@ namespace ListUpdaterEngine
         /// This overload matches the one above. Change both together so the row values stay the
         /// same for either item type.
         /// </summary>
-        private void SetFieldValues(__n9571a7e38acef1757c493517.LibraryFolder item)
+        private void SetFieldValues(RemoteSiteModel.LibraryFolder item)
         {
             DateTime dateTime = DateTime.MinValue;
 
@@ -768,7 +768,7 @@ namespace ListUpdaterEngine
                             this.qFzLeZ = this.RuleConditionTable.NewRow();
                         }
 
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in fq.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in fq.GetListFields())
                         {
                             if (field.q4CKF() && field.GetInternalName() != u.xn())
                             {

@@ -153,10 +153,10 @@ namespace ListUpdaterEngine
         /// it also sets the list's batch size and builds the list reader. Returns null on any
         /// failure, with the SOAP detail or message kept in ResultRemarks.
         /// </summary>
-        private __n9571a7e38acef1757c493517.SiteList GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.WebConnection processor, SharePointEnvironment environment)
+        private RemoteSiteModel.SiteList GetListObject(string listUrl, __n8831e52a606fea458d2c00e5.WebConnection processor, SharePointEnvironment environment)
         {
-            __n9571a7e38acef1757c493517.ConnectedSiteInfo site = null;
-            __n9571a7e38acef1757c493517.SiteList listObject = null;
+            RemoteSiteModel.ConnectedSiteInfo site = null;
+            RemoteSiteModel.SiteList listObject = null;
             string errorMessage = ""; 
             try
             {
@@ -388,7 +388,7 @@ namespace ListUpdaterEngine
 
                     // Each item has its own try block, so one failing item is logged and the rest
                     // still run.
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField item in fp.awg)
+                    foreach (RemoteSiteModel.RemoteListField item in fp.awg)
                         try
                         {
                             gy = u.acp();

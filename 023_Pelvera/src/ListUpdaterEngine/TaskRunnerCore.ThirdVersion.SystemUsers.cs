@@ -17,7 +17,7 @@ namespace ListUpdaterEngine {
         /// nothing to the item and does not log the created-by or modified-by error text. The
         /// overload below is the one that sets the fields.
         /// </summary>
-        private void UpdateSystemUsers(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a e) {
+        private void UpdateSystemUsers(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e) {
             string preCheckMessage = "";
             // Any text from jv(true) means the pre-check failed. In that case no user is resolved,
             // and the message is logged in the else branch instead.
@@ -319,7 +319,7 @@ namespace ListUpdaterEngine {
         /// greater than zero. It logs each error and writes the resolved user onto the item's
         /// field.
         /// </summary>
-        private void UpdateSystemUsers(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e) {
+        private void UpdateSystemUsers(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e) {
             string preCheckMessage = "";
             preCheckMessage = jv(true);
             if ((preCheckMessage == "")) {
@@ -481,7 +481,7 @@ namespace ListUpdaterEngine {
                     // The field is written only when the check on e passes. Otherwise the user is
                     // resolved and logged but never stored.
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        __n9571a7e38acef1757c493517.RemoteListField SharePointUser = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.έ());
+                        RemoteSiteModel.RemoteListField SharePointUser = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.έ());
                         // Both halves require an ID above zero, so any resolved ID is written,
                         // including when a note about the alternate user is present.
                         if (((string.IsNullOrEmpty(createdByError) && (createdByUserId > 0)) 
@@ -652,7 +652,7 @@ namespace ListUpdaterEngine {
                     this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, modifiedByError);
                     this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                     if (e.GetWeb().__n3bb7b983834f2523ff7a01f9()) {
-                        __n9571a7e38acef1757c493517.RemoteListField modifiedByField = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.ΰ());
+                        RemoteSiteModel.RemoteListField modifiedByField = this.fq.GetListFields().__ne4c57ab5376b93f4b1464415(u.ΰ());
                         // The condition reduces to modifiedByUserId > 0. Any positive ID is
                         // written, whether or not a note was logged.
                         if (((string.IsNullOrEmpty(modifiedByError) && (modifiedByUserId > 0)) 

@@ -1,6 +1,6 @@
 namespace ListUpdaterEngine {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
-        internal string ie(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb listItem, __n9571a7e38acef1757c493517.RemoteListField field, string value, out string termValue) {
+        internal string ie(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb listItem, RemoteSiteModel.RemoteListField field, string value, out string termValue) {
             // This value is only a placeholder. Both taxonomy branches overwrite it from the field
             // before any lookup.
             int lcid = 100;
@@ -33,7 +33,7 @@ namespace ListUpdaterEngine {
                         if (term == null && field.AllowsFillIn()) {
                             try {
                                 term = CreateMissingTermPath(field, trimmed);
-                            } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                            } catch (RemoteSiteModel.QqkTi) {
                                 term = null;
                                 error = string.Concat(u.apn(), trimmed, u.apo());
                             } catch (System.Exception ex) {
@@ -73,11 +73,11 @@ namespace ListUpdaterEngine {
                             }
                         }
                     } else if ((object)field != null) {
-                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(trimmed);
+                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(trimmed);
                         if ((object)term == null && field.AllowsFillIn()) {
                             try {
                                 term = ig(field, trimmed);
-                            } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                            } catch (RemoteSiteModel.QqkTi) {
                                 term = null;
                                 error = string.Concat(u.apn(), trimmed, u.apo());
                             } catch (System.Exception ex) {
@@ -133,7 +133,7 @@ namespace ListUpdaterEngine {
                             if (term == null && field.AllowsFillIn()) {
                                 try {
                                     term = CreateMissingTermPath(field, label);
-                                } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                                } catch (RemoteSiteModel.QqkTi) {
                                     term = null;
                                     invalid = string.Concat(invalid, label, u.akt());
                                 } catch (System.Exception ex) {
@@ -183,11 +183,11 @@ namespace ListUpdaterEngine {
                     } else if ((object)field != null) {
                         string[] labels = trimmed.Split(new char[] { ';' }, System.StringSplitOptions.RemoveEmptyEntries);
                         foreach (string label in labels) {
-                            __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(label);
+                            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 term = field.GetTermAtPath(label);
                             if ((object)term == null && field.AllowsFillIn()) {
                                 try {
                                     term = ig(field, label);
-                                } catch (__n9571a7e38acef1757c493517.QqkTi) {
+                                } catch (RemoteSiteModel.QqkTi) {
                                     term = null;
                                     invalid = string.Concat(invalid, label, u.akt());
                                 } catch (System.Exception ex) {
@@ -235,7 +235,7 @@ namespace ListUpdaterEngine {
         /// when nothing matches or when any lookup step throws. With several same-named terms and
         /// no path, the first one returned wins.
         /// </summary>
-        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails FindTerm(__n9571a7e38acef1757c493517.RemoteListField field, string termText, int lcid) {
+        private Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails FindTerm(RemoteSiteModel.RemoteListField field, string termText, int lcid) {
             string text = string.Empty;
             bool hasPath = false;
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails match = null;
@@ -310,7 +310,7 @@ namespace ListUpdaterEngine {
         /// when every level already exists. Throws QqkTi for forbidden characters, and
         /// ApplicationException when a lookup or the create fails.
         /// </summary>
-        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(__n9571a7e38acef1757c493517.RemoteListField field, string termPath) {
+        internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails CreateMissingTermPath(RemoteSiteModel.RemoteListField field, string termPath) {
             Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
@@ -335,7 +335,7 @@ namespace ListUpdaterEngine {
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.api(), new object[] { u.apf(), ex.Message });
                 }
                 if (hasInvalidChars) {
-                    throw new __n9571a7e38acef1757c493517.QqkTi(termPath);
+                    throw new RemoteSiteModel.QqkTi(termPath);
                 }
                 for (int index = 0; index < parts.Length; index++) {
                     try {
@@ -379,8 +379,8 @@ namespace ListUpdaterEngine {
         /// Same walk as CreateMissingTermPath, but using the field's own lookup and create calls. The parent
         /// starts at Guid.Empty, so a fully missing path is created under that empty id.
         /// </summary>
-        internal static __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 ig(__n9571a7e38acef1757c493517.RemoteListField field, string termPath) {
-            __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
+        internal static RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 ig(RemoteSiteModel.RemoteListField field, string termPath) {
+            RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 created = null;
             string failure = string.Empty;
             if ((object)field != null && field.AllowsFillIn()) {
                 string[] parts = termPath.Split(new string[] { u.apc() }, System.StringSplitOptions.RemoveEmptyEntries);
@@ -401,7 +401,7 @@ namespace ListUpdaterEngine {
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(u.apd(), u.ape(), new object[] { u.apf(), ex.Message });
                 }
                 if (hasInvalidChars) {
-                    throw new __n9571a7e38acef1757c493517.QqkTi(termPath);
+                    throw new RemoteSiteModel.QqkTi(termPath);
                 }
                 for (int index = 0; index < parts.Length; index++) {
                     try {
@@ -411,7 +411,7 @@ namespace ListUpdaterEngine {
                         // Prefixes here start with a bare separator rather than the field's root
                         // value.
                         string partialPath = string.Concat(u.apc(), string.Join(u.apc(), parts, 0, index + 1));
-                        __n9571a7e38acef1757c493517.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.GetTermAtPath(partialPath);
+                        RemoteSiteModel.RemoteListField.RfL7g.__n5f3b5821be42a3d88d882301 existing = field.GetTermAtPath(partialPath);
                         if ((object)existing == null) {
                             missingPath = string.Join(u.apc(), parts, index, parts.Length - index);
                             break;
@@ -457,7 +457,7 @@ namespace ListUpdaterEngine {
             fd = "";
             fe = null;
             // A fresh list per item. The ie methods add each field to it at most once.
-            fo = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.RemoteListField>();
+            fo = new System.Collections.Generic.List<RemoteSiteModel.RemoteListField>();
             ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
             if (fq.__n1c5b1d8e326d96069b1abf1a()) {
                 ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
@@ -466,7 +466,7 @@ namespace ListUpdaterEngine {
             approvalStatusError = "";
             hd = u.vr();
         }
-        private void ii(__n9571a7e38acef1757c493517.SiteList source) {
+        private void ii(RemoteSiteModel.SiteList source) {
             listTemplateId = string.Empty;
             listBaseType = string.Empty;
             try {
@@ -482,7 +482,7 @@ namespace ListUpdaterEngine {
         /// Defaults keep the log fields usable when the file is not loaded: size 0, both times set
         /// to now, and empty strings.
         /// </summary>
-        private void MtVniZ(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a file) {
+        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a file) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;
@@ -515,7 +515,7 @@ namespace ListUpdaterEngine {
         /// Same as MtVniZ, but for a list item. The size is always 0 here because it is never read
         /// from the item.
         /// </summary>
-        private void ZOFov(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item) {
+        private void ZOFov(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item) {
             y0wycZ = "";
             eh = 0d;
             createdDate = System.DateTime.Now;
@@ -547,7 +547,7 @@ namespace ListUpdaterEngine {
         /// from the source itself. The second time defaults to MinValue, not now, so an unloaded
         /// value can be told apart.
         /// </summary>
-        private void ij(__n9571a7e38acef1757c493517.LibraryFolder source, bool useListItem) {
+        private void ij(RemoteSiteModel.LibraryFolder source, bool useListItem) {
             itemCreatedDate = System.DateTime.Now;
             en = System.DateTime.MinValue;
             itemAuthor = string.Empty;
@@ -555,7 +555,7 @@ namespace ListUpdaterEngine {
             eo = string.Empty;
             Rvpqe = string.Empty;
             eq = string.Empty;
-            __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b listItem = null;
+            RemoteSiteModel.__n5b65c8d2f999be42dfda165b listItem = null;
             try {
                 if (useListItem) {
                     listItem = source.__n0e1977c003de40bf4804af25();

@@ -14,7 +14,7 @@ using __n7c39e98d38fce0853e82c4d1;
 using __n8831e52a606fea458d2c00e5;
 using __n974c715118d440903e19d2c3;
 using __n996edcd1924174a0acd96828;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using __nad23ee7753e71e09db47aadf;
 using __nc3aabf9d072d911f7f281961;
 using __nd696e69bc17857f94b8e2375;
@@ -346,7 +346,7 @@ namespace ListUpdaterEngine
                                 this.overwriteModifiedSettings)
                             {
                                 string tempSharepointUrlInstance = sharepointSiteDestination;
-                                __n9571a7e38acef1757c493517.LibraryFolder targetFolderObject;
+                                RemoteSiteModel.LibraryFolder targetFolderObject;
                                 object remoteObject;
                                 Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType;
                                 // Trailing slashes and backslashes are removed so the folder
@@ -747,7 +747,7 @@ namespace ListUpdaterEngine
                     if (remoteObjectType == RequestManagement.RemoteObjectType.Folder)
                     {
                         this.sourceReferenceInstance = sharepointContentUrlInstance;
-                        this.targetFolder = objectInstance as __n9571a7e38acef1757c493517.LibraryFolder;
+                        this.targetFolder = objectInstance as RemoteSiteModel.LibraryFolder;
                     }
                     else if (remoteObjectType == RequestManagement.RemoteObjectType.Site)
                     {
@@ -805,7 +805,7 @@ namespace ListUpdaterEngine
         private bool ResolveCreateTarget(ref object sharepointUrlTemp, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType)
         {
             string folderTargetUrl = string.Empty;
-            __n9571a7e38acef1757c493517.LibraryFolder parentFolderObject = this.targetFolder;
+            RemoteSiteModel.LibraryFolder parentFolderObject = this.targetFolder;
             if (!string.IsNullOrEmpty(this.currentContextUrl))
             {
                 folderTargetUrl = string.Concat(this.targetFolder.GetUrl(), u.с(), this.currentContextUrl);
@@ -851,9 +851,9 @@ namespace ListUpdaterEngine
         /// </summary>
         internal bool ProcessCurrentItem()
         {
-            __n9571a7e38acef1757c493517.LibraryFolder folderObject = null;
+            RemoteSiteModel.LibraryFolder folderObject = null;
             Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType = RequestManagement.RemoteObjectType.None;
-            List<__n9571a7e38acef1757c493517.LibraryFolder.__n170fc4542b4ec625ab159f61> mergedPathReferenceList = null;
+            List<RemoteSiteModel.LibraryFolder.__n170fc4542b4ec625ab159f61> mergedPathReferenceList = null;
             object sharepointUrlTemp_ = null;
             bool isTopLevelItemsOnly = false;
             this.destinationReference = this.referenceType;
@@ -935,7 +935,7 @@ namespace ListUpdaterEngine
                 {
                     // An exception on one matched item is logged and the rest still run. A false
                     // result from ProcessTarget stops the loop.
-                    foreach (__n9571a7e38acef1757c493517.LibraryFolder.__n170fc4542b4ec625ab159f61 progressDocKITInstance in mergedPathReferenceList)
+                    foreach (RemoteSiteModel.LibraryFolder.__n170fc4542b4ec625ab159f61 progressDocKITInstance in mergedPathReferenceList)
                     {
                         try
                         {
@@ -968,16 +968,16 @@ namespace ListUpdaterEngine
         /// order: processing stopped, then user abort, then the application health or evaluation
         /// limit. Returns false on cancellation, evaluation limit or an exception.
         /// </summary>
-        private bool ProcessTarget(__n9571a7e38acef1757c493517.LibraryFolder folderObject, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType, object targetPathInstance, bool isTopLevelItemsOnly)
+        private bool ProcessTarget(RemoteSiteModel.LibraryFolder folderObject, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType sharepointRemoteObjectType, object targetPathInstance, bool isTopLevelItemsOnly)
         {
             bool fileProcessStatus = true;
-            __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a retrievedFolder = null;
-            __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b retrievedSite = null;
+            RemoteSiteModel.__n39ffb7a14bf91d51421f087a retrievedFolder = null;
+            RemoteSiteModel.__n5b65c8d2f999be42dfda165b retrievedSite = null;
             try
             {
                 if (sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Folder || sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site)
                 {
-                    folderObject = sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site ? this.progressDocKITAPI.GetRootFolder() : targetPathInstance as __n9571a7e38acef1757c493517.LibraryFolder;
+                    folderObject = sharepointRemoteObjectType == RequestManagement.RemoteObjectType.Site ? this.progressDocKITAPI.GetRootFolder() : targetPathInstance as RemoteSiteModel.LibraryFolder;
                     ProcessFolder(this.itemActionOptions, folderObject, (this.progressDocKITAPI.GetBaseType() != 1), isTopLevelItemsOnly);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }
@@ -1000,7 +1000,7 @@ namespace ListUpdaterEngine
                     // Single-item targets restart per-item progress at zero of one step.
                     trackElementProgress = 1;
                     currentProgressValue = 0;
-                    retrievedFolder = targetPathInstance as __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
+                    retrievedFolder = targetPathInstance as RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
                     ProcessRetrievedFolder(this.itemActionOptions, retrievedFolder);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }
@@ -1017,7 +1017,7 @@ namespace ListUpdaterEngine
                 {
                     trackElementProgress = 1;
                     currentProgressValue = 0;
-                    retrievedSite = targetPathInstance as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                    retrievedSite = targetPathInstance as RemoteSiteModel.__n5b65c8d2f999be42dfda165b;
                     ProcessRetrievedSite(this.itemActionOptions, retrievedSite);
                     if (!this.processInProgress)
                     { this.updateResult = UpdateResult.CouldntContinue; }

@@ -25,7 +25,7 @@ namespace ListUpdaterEngine
         /// taken from Item. The version, date, user, approval and reset steps all run only when the
         /// action is not Delete.
         /// </summary>
-        private void UpdateColumnsTable(__n9571a7e38acef1757c493517.LibraryFolder Item, bool isFolder)
+        private void UpdateColumnsTable(RemoteSiteModel.LibraryFolder Item, bool isFolder)
         {
             DataRow[] rowItem = null;
             // When no row matches, rowItem is null or empty; the item is then treated as a list
@@ -383,7 +383,7 @@ namespace ListUpdaterEngine
         /// Adds a "+ name" line to _UpdateStatus for each rule column that is in the metadata list,
         /// has an empty GetDefaultValue value, is not a mapped value, and is empty on the item.
         /// </summary>
-        private void ConflictingColumnsList(__n9571a7e38acef1757c493517.LibraryFolder Item)
+        private void ConflictingColumnsList(RemoteSiteModel.LibraryFolder Item)
         {
             // The status is ended with a newline first so that the conflict lines start on their
             // own line.
@@ -396,7 +396,7 @@ namespace ListUpdaterEngine
                 // _metadataColumnsList is loaded.
                 if (_metadataColumnsList != null)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField metaData in (System.Collections.CollectionBase)_dockitListManagement.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField metaData in (System.Collections.CollectionBase)_dockitListManagement.GetListFields())
                     {
                         if (metaData != null)
                         {
@@ -445,7 +445,7 @@ namespace ListUpdaterEngine
         /// Returns true when the named column is null or empty on the item; if reading the column
         /// throws, it also returns true, so the column is counted as conflicting.
         /// </summary>
-        private bool UsedByOtherConColumn(__n9571a7e38acef1757c493517.LibraryFolder Item, string strOtherColName)
+        private bool UsedByOtherConColumn(RemoteSiteModel.LibraryFolder Item, string strOtherColName)
         {
             bool boolVal = true;
             try
@@ -545,7 +545,7 @@ namespace ListUpdaterEngine
         /// goes ahead. It returns false, after writing the item result, when the update is skipped
         /// or invalid; it returns true when the sync should continue.
         /// </summary>
-        private bool SharepointMetadataInitializeUpdateItem(__n9571a7e38acef1757c493517.LibraryFolder Item, string strFilePath, bool isFolder)
+        private bool SharepointMetadataInitializeUpdateItem(RemoteSiteModel.LibraryFolder Item, string strFilePath, bool isFolder)
         {
             // The return value is discarded; only the call itself takes place.
             Item.__na125081a0ea7a5c88b26f709();
@@ -706,7 +706,7 @@ namespace ListUpdaterEngine
         /// Loads the item form through the call on colItem; on failure or an exception it returns
         /// false and sets _exceptionMessage, adding the error text when there is any.
         /// </summary>
-        private bool SharepointMetadataInitializeUpdateFile(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataInitializeUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -739,7 +739,7 @@ namespace ListUpdaterEngine
         /// Undoes a loaded form. For a SOAP fault, the detail text is used instead of the exception
         /// message.
         /// </summary>
-        private bool SharepointMetadataRevertUpdateFile(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SharepointMetadataRevertUpdateFile(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -778,7 +778,7 @@ namespace ListUpdaterEngine
         /// with false and tries once more; the first error text is kept only when the retry fails
         /// too.
         /// </summary>
-        private bool SetUpdatedMetadata(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -828,7 +828,7 @@ namespace ListUpdaterEngine
         /// A single attempt with the false-flag XML; a failure is both logged and stored in
         /// _exceptionMessage.
         /// </summary>
-        private bool SetUpdatedMetadataProperties(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool SetUpdatedMetadataProperties(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool boolVal = true;
             string _strErrMsg = string.Empty;
@@ -871,7 +871,7 @@ namespace ListUpdaterEngine
         /// Resets the item status and runs JDuol; success adds to _successRecords, while failure
         /// sets a no-permission message with the error text.
         /// </summary>
-        private bool PrepareUpdateItem(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem)
+        private bool PrepareUpdateItem(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -920,7 +920,7 @@ namespace ListUpdaterEngine
         /// was loaded is reverted if the update fails, or gets its user info written if it
         /// succeeds.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1014,7 +1014,7 @@ namespace ListUpdaterEngine
         /// manager when it was updated recently and _supportSPO is set; older sites take the qu
         /// path for recent updates and also write a version log.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b File, out string _UpdateSuccessMsg, out string _exceptionMsg)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File, out string _UpdateSuccessMsg, out string _exceptionMsg)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1145,7 +1145,7 @@ namespace ListUpdaterEngine
         /// titles, or from all version fields when none are given. Any lines produced are appended
         /// to _exceptionMessage.
         /// </summary>
-        private void WriteLogMessage(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b File)
+        private void WriteLogMessage(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
         {
             string _retLogMsg = string.Empty;
             StringBuilder _sbLog = new StringBuilder();
@@ -1250,7 +1250,7 @@ namespace ListUpdaterEngine
         /// Resets the status and saves system properties; success adds to _successRecords and
         /// clears the messages.
         /// </summary>
-        private bool PrepareUpdateWorkingCopy(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b File)
+        private bool PrepareUpdateWorkingCopy(RemoteSiteModel.__n5b65c8d2f999be42dfda165b File)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1297,7 +1297,7 @@ namespace ListUpdaterEngine
         /// Saves list item properties and always writes the item result, whether the save succeeds
         /// or fails.
         /// </summary>
-        private bool PrepareUpdateListItem(__n9571a7e38acef1757c493517.LibraryFolder Item)
+        private bool PrepareUpdateListItem(RemoteSiteModel.LibraryFolder Item)
         {
             bool _retValue = true;
             string _strErrMsg = string.Empty;
@@ -1358,7 +1358,7 @@ namespace ListUpdaterEngine
         /// and any other action gives true. A null column, a different name or an exception gives
         /// false.
         /// </summary>
-        private bool ValidateMetadataRule(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a colItem, __n9571a7e38acef1757c493517.RemoteListField _MappingColumn)
+        private bool ValidateMetadataRule(RemoteSiteModel.__n39ffb7a14bf91d51421f087a colItem, RemoteSiteModel.RemoteListField _MappingColumn)
         {
             try
             {

@@ -186,7 +186,7 @@ Namespace SharePointConnection
     End Class
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
     Partial Public Class SiteDataResult
         Public Function GetUrl() As String
             Return Url
@@ -212,10 +212,10 @@ Namespace SharePointClientHost
         Private connectedWeb As Pelvera.SharePoint.Remoting.SPWeb
 
         ''' <summary>Connects to the web at url; its users and permission levels are then listed by ProcessRequest.</summary>
-        Public Function GetSiteData(ByVal url As String, ByRef statusInfo As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As Global.__n9571a7e38acef1757c493517.SiteDataResult
+        Public Function GetSiteData(ByVal url As String, ByRef statusInfo As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As Global.RemoteSiteModel.SiteDataResult
             connectedWeb = Connect(url, String.Empty, updater)
             If connectedWeb Is Nothing Then Throw New SiteServices.VerificationException(url)
-            Return New Global.__n9571a7e38acef1757c493517.SiteDataResult(connectedWeb)
+            Return New Global.RemoteSiteModel.SiteDataResult(connectedWeb)
         End Function
 
         ''' <summary>Hands the connected web's site users (LoadUsers) or permission levels (LoadPermissionLevels) to the handler.</summary>

@@ -119,11 +119,11 @@ Namespace SiteServices
         Implements ActivityExport.IImportView
 
         ''' <summary>The web is its own view (the items page holds it as the view ImportForm takes).</summary>
-        Private Property View As Global.__n9571a7e38acef1757c493517.SiteDataResult Implements ActivityExport.IImportView.Web
+        Private Property View As Global.RemoteSiteModel.SiteDataResult Implements ActivityExport.IImportView.Web
             Get
                 Return Me
             End Get
-            Set(ByVal value As Global.__n9571a7e38acef1757c493517.SiteDataResult)
+            Set(ByVal value As Global.RemoteSiteModel.SiteDataResult)
             End Set
         End Property
     End Class

@@ -21,7 +21,7 @@ Namespace SiteServices
     ''' <summary>The destination web a connection check reached: the web ImportForm and the navigators hold
     ''' (ActivityExport.IImportView's Web), with the URL the task keeps.</summary>
     Public Class SiteDataResult
-        Inherits Global.__n9571a7e38acef1757c493517.SiteDataResult
+        Inherits Global.RemoteSiteModel.SiteDataResult
 
         Public Sub New(ByVal web As Pelvera.SharePoint.Remoting.SPWeb)
             MyBase.New(web)

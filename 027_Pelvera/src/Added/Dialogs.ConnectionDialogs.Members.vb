@@ -369,11 +369,11 @@ Namespace DataConnections
     ''' <summary>The connection as FileBrowserForm holds it (its site): a connected destination web (ImportForm's
     ''' SiteDataResult) with the credentials the form connects its remote tree with.</summary>
     Partial Public Class DatabaseConnection
-        Private _web As __n9571a7e38acef1757c493517.SiteDataResult
+        Private _web As RemoteSiteModel.SiteDataResult
 
         ''' <summary>The connection of a connected web.</summary>
         Public Shared Function ForWeb(ByVal web As SPWeb, ByVal credentials As ICredentials) As DatabaseConnection
-            Return New DatabaseConnection With {._web = New __n9571a7e38acef1757c493517.SiteDataResult(web), ._credentials = credentials}
+            Return New DatabaseConnection With {._web = New RemoteSiteModel.SiteDataResult(web), ._credentials = credentials}
         End Function
 
         ''' <summary>Nothing is held: the web's lists are read again on each call.</summary>
@@ -387,7 +387,7 @@ Namespace DataConnections
 
         ''' <summary>The library that holds a URL of the web, or Nothing.</summary>
         Public Function Ifpm9(ByVal url As String) As LibraryFolder
-            Dim library As __n9571a7e38acef1757c493517.LibraryFolder = _web.Ifpm9(url)
+            Dim library As RemoteSiteModel.LibraryFolder = _web.Ifpm9(url)
             If library Is Nothing Then Return Nothing
             Return New LibraryFolder(library.Library)
         End Function
@@ -395,9 +395,9 @@ Namespace DataConnections
 
     ''' <summary>A list of the web.</summary>
     Public Class SiteList
-        Private ReadOnly _list As __n9571a7e38acef1757c493517.SharedItem
+        Private ReadOnly _list As RemoteSiteModel.SharedItem
 
-        Public Sub New(ByVal list As __n9571a7e38acef1757c493517.SharedItem)
+        Public Sub New(ByVal list As RemoteSiteModel.SharedItem)
             _list = list
         End Sub
 

@@ -18,12 +18,12 @@ Namespace ActivityExport
 
     ''' <summary>A holder of the connected destination web (ImportForm; the task wizard's pages hand it on).</summary>
     Public Interface IImportView
-        Property Web As __n9571a7e38acef1757c493517.SiteDataResult
+        Property Web As RemoteSiteModel.SiteDataResult
     End Interface
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     ''' <summary>The connected destination web (032's SPWeb through Pelvera.Dockit.Web) under the names ImportForm calls.</summary>
     Public Class SiteDataResult
@@ -264,7 +264,7 @@ Namespace SharePointConnection
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() DestinationURLTextBox.Text.Trim())))
             If Not ValidateSourcePath(destinationPath) Then Return
             Dim library As Pelvera.Dockit.RemoteList = Nothing
-            Dim typed As __n9571a7e38acef1757c493517.LibraryFolder = _web.Ifpm9(destinationPath)
+            Dim typed As RemoteSiteModel.LibraryFolder = _web.Ifpm9(destinationPath)
             If typed IsNot Nothing Then library = typed.Library
             Dim listID As String = If(library Is Nothing, String.Empty, library.GetID().ToString())
             Dim listTitle As String = If(library Is Nothing, String.Empty, library.GetTitle())

@@ -11,7 +11,7 @@ Imports ConnectionTypes
 Imports LoggerProvider
 Imports ApplicationHost
 Imports WizardViews
-Imports __n9571a7e38acef1757c493517
+Imports RemoteSiteModel
 Namespace Dialogs
 ''' <summary>
 ''' This collects principals and rights for the chosen task list into the public lists. It reads

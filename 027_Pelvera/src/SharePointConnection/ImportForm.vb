@@ -14,7 +14,7 @@ Public Class ImportForm
 #Region " Variables & Properties"
 
     Private _taskSettings As ImportModel.ContentSource
-    Private _web As __n9571a7e38acef1757c493517.SiteDataResult
+    Private _web As RemoteSiteModel.SiteDataResult
     ''' <summary>
     ''' RefreshSourceTreeView does nothing while this is False, so selection and expansion events
     ''' raised before Shown start no load.
@@ -1006,7 +1006,7 @@ Public Class ImportForm
         DestinationTreeView.Invoke(New ClearNodeNodes(AddressOf node.Nodes.Clear))
         Try
             _web.Dispose()
-            For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.GetLists()
+            For Each list As RemoteSiteModel.SharedItem In _web.GetLists()
                 Try
                     If list.__n44743630dc4ac83e8f128480() = 1 Then
                         If Not list.IsHidden() Then
@@ -1027,7 +1027,7 @@ Public Class ImportForm
         End Try
     End Sub
 
-    Private Sub LoadFolders(ByVal node As TreeNode, ByVal list As __n9571a7e38acef1757c493517.LibraryFolder)
+    Private Sub LoadFolders(ByVal node As TreeNode, ByVal list As RemoteSiteModel.LibraryFolder)
         Dim LoadFirstLevelFolderNodeCount As Boolean = False ' To check whether the Tree node is already expanded or not
         processStatusUpdater.CanCancel = True
         processStatusUpdater.OnProcessStatusUpdate(UiText.dgh())
@@ -1035,11 +1035,11 @@ Public Class ImportForm
         DestinationTreeView.Invoke(New ClearNodeNodes(AddressOf node.Nodes.Clear))
 
         Dim child As TreeNode
-        Dim subFolders As __n9571a7e38acef1757c493517.SubFolderList
+        Dim subFolders As RemoteSiteModel.SubFolderList
         Try
             list.Dispose()
             subFolders = list.GetSubFolders()
-            For Each folders As __n9571a7e38acef1757c493517.LibraryFolder In list.GetSubFolders()
+            For Each folders As RemoteSiteModel.LibraryFolder In list.GetSubFolders()
                 Try
                     child = New TreeNode(folders.RpBinZ())
                     child.ImageKey = UiText.dee()     ' -- Added for Folder Images
@@ -1281,7 +1281,7 @@ Public Class ImportForm
     Private Function ValidateSourcePath(ByRef strsourcepath As String) As Boolean
         Dim validatedpath As Boolean = False
         Dim existingPath As String
-        Dim array_collection As __n9571a7e38acef1757c493517.LibraryFolder
+        Dim array_collection As RemoteSiteModel.LibraryFolder
         Try
             If Not String.IsNullOrEmpty(strsourcepath) Then
 
@@ -1786,11 +1786,11 @@ Public Class ImportForm
     ''' This must be set before Shown; LoadDestinationTreeView reads it, and any error there is only
     ''' logged.
     ''' </summary>
-    Public Property Web As __n9571a7e38acef1757c493517.SiteDataResult Implements ActivityExport.IImportView.Web
+    Public Property Web As RemoteSiteModel.SiteDataResult Implements ActivityExport.IImportView.Web
         Get
             Return Me._web
         End Get
-        Set(ByVal value As __n9571a7e38acef1757c493517.SiteDataResult)
+        Set(ByVal value As RemoteSiteModel.SiteDataResult)
             Me._web = value
         End Set
     End Property

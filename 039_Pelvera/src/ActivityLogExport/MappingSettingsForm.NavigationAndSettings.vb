@@ -79,7 +79,7 @@ Partial Public Class MappingSettingsForm
                     Else
                         filter = New NodeFilter(serverUrl, RemotingRequestBuilder.BuildRequestName(), userCredentials, StsProvider.Office365, Me.FindForm())
                     End If
-                    Dim connection As __n9571a7e38acef1757c493517.SiteConnection = filter.ConnectToWeb(siteUrl, "", Nothing)
+                    Dim connection As RemoteSiteModel.SiteConnection = filter.ConnectToWeb(siteUrl, "", Nothing)
                     Dim targetView As ListView = CType(e.GetArguments()(0), ListView)
                     ' Clearing between BeginUpdate and EndUpdate repaints the view once, not once
                     ' per removed item.

@@ -1,7 +1,7 @@
 ' The version label value that the export wizard's version page reads its version range into (declared nowhere under
 ' this name): a label read as a version by the engine's VersionHelper (018), compared by number, written back as
 ' its version text.
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     Public NotInheritable Class VersionLabelValue
 

@@ -342,9 +342,9 @@ Namespace CollectionModel
         Private connectedSite As Pelvera.SharePoint.Remoting.SPWeb
 
         ''' <summary>Connects to the site (the mapping templates window's list pickers).</summary>
-        Public Function ConnectToWeb(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As __n9571a7e38acef1757c493517.SiteConnection
+        Public Function ConnectToWeb(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As RemoteSiteModel.SiteConnection
             connectedSite = Connect(url, fileUrl, updater)
-            Return New __n9571a7e38acef1757c493517.SiteConnection(connectedSite)
+            Return New RemoteSiteModel.SiteConnection(connectedSite)
         End Function
 
         ''' <summary>Hands the connected site's lists to the collector (GetLists).</summary>
@@ -359,7 +359,7 @@ Namespace CollectionModel
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     ''' <summary>A connected site as the mapping templates window reads it: its address and its version.</summary>
     Public Class SiteConnection

@@ -5,7 +5,7 @@
 '    SiteConnection – project alias);
 '  - the progress reporter's busy flag (ReportProgressChanged = the status dialog's marquee), the stored profile names
 '    (CredentialStore.GetCredentialProfiles), and SiteModel's ProcessException (caught before ApplicationException;
-'    the hashed namespace __n9571a7e38acef1757c493517 is where the site pages name it; nothing throws it).
+'    the hashed namespace RemoteSiteModel is where the site pages name it; nothing throws it).
 Friend NotInheritable Class ResourceStrings
     Friend NotInheritable Class Strings2
         Inherits ExportWizard.Strings2
@@ -52,7 +52,7 @@ Namespace WizardViews
 
 End Namespace
 
-Namespace __n9571a7e38acef1757c493517
+Namespace RemoteSiteModel
 
     Public Class ProcessException
         Inherits ApplicationException

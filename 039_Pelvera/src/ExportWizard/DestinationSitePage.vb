@@ -468,7 +468,7 @@ Partial Public Class DestinationSitePage
             Else
                 _sitesError = String.Empty
             End If
-        Catch ex As __n9571a7e38acef1757c493517.ProcessException
+        Catch ex As RemoteSiteModel.ProcessException
             If ex.InnerException IsNot Nothing Then
                 If TypeOf ex.InnerException Is System.Web.Services.Protocols.SoapException Then
                     _sitesError = If(CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail Is Nothing, String.Empty, CType(ex.InnerException, System.Web.Services.Protocols.SoapException).Detail.InnerText)

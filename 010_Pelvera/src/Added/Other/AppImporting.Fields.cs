@@ -4,7 +4,7 @@
 using System.Collections.Generic;
 using System.Collections.Specialized;
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Importing
 {

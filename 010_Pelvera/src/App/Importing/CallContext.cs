@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Importing
 {
@@ -95,7 +95,7 @@ namespace App.Importing
             get { return response; }
             set { response = value; }
         }
-        public __n9571a7e38acef1757c493517.ContentItem Options
+        public RemoteSiteModel.ContentItem Options
         {
             get { return options; }
             set { options = value; }

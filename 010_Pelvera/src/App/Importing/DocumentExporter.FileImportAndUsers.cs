@@ -10,7 +10,7 @@ using System.IO;
 using Contracts;
 using DSOFile;
 using Export.Data;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Pelvera.DocKIT;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Dockit.Importing.DocKITListManagement12;

@@ -36,10 +36,10 @@ namespace App.Importing
 			string parentPath = string.Empty;
 			string webRelativeUrl = string.Empty;
 			SyncRequest retCtxObject = null;
-			__n9571a7e38acef1757c493517.ContentTypeId fileSystemInfo = null;
-			__n9571a7e38acef1757c493517.FileIdentity spIdentity = null;
-			__n9571a7e38acef1757c493517.ContentItem spTargetItem = null;
-			__n9571a7e38acef1757c493517.ContentItem spOptionsItem = null;
+			RemoteSiteModel.ContentTypeId fileSystemInfo = null;
+			RemoteSiteModel.FileIdentity spIdentity = null;
+			RemoteSiteModel.ContentItem spTargetItem = null;
+			RemoteSiteModel.ContentItem spOptionsItem = null;
 			ItemInfo logInfo = null;
 			CallContext sPCtxObject = null;
 			Dictionary<string, object> parentProps = null;
@@ -91,7 +91,7 @@ namespace App.Importing
 					}
 					try
 					{
-						fileSystemInfo = (__n9571a7e38acef1757c493517.ContentTypeId) retCtxObject.Sources[0].wcGBFZ;
+						fileSystemInfo = (RemoteSiteModel.ContentTypeId) retCtxObject.Sources[0].wcGBFZ;
 						Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Export.Data.ImportMessages.bgn(), Export.Data.ImportMessages.bpc(), Export.Data.ImportMessages.bpd());
 						if (!spTargetItem.__ncaf97de34d89f8a7e0b0c006())
 						{
@@ -375,8 +375,8 @@ namespace App.Importing
 			double timeUsed = 0;
 			string spCtxFullPath = string.Empty;
 			string spCtxValue = string.Empty;
-			__n9571a7e38acef1757c493517.ContentFile webObj = null;
-			__n9571a7e38acef1757c493517.FileIdentity identity = null;
+			RemoteSiteModel.ContentFile webObj = null;
+			RemoteSiteModel.FileIdentity identity = null;
 			CallContext spCtxObject = null;
 			ItemInfo errorLog = null;
 			SyncRequest retCtxObject = null;
@@ -389,7 +389,7 @@ namespace App.Importing
 				timeUsed = spCtxObject.Weight;
 				spCtxFullPath = spCtxObject.Title;
 				spCtxValue = spCtxObject.Mode;
-				webObj = currentMigObject as __n9571a7e38acef1757c493517.ContentFile;
+				webObj = currentMigObject as RemoteSiteModel.ContentFile;
 				identity = webObj.GetList();
 				// When file import is disallowed, the method returns early. This return also skips
 				// the progress report and the disposal further down.
@@ -522,9 +522,9 @@ namespace App.Importing
 			string impResult = string.Empty;
 			string exErrorMsg = string.Empty;
 			string nwCurPath = string.Empty;
-			__n9571a7e38acef1757c493517.ContentFile wbObj = null;
-			__n9571a7e38acef1757c493517.ContentItem lstObj = null;
-			__n9571a7e38acef1757c493517.FileIdentity identity = null;
+			RemoteSiteModel.ContentFile wbObj = null;
+			RemoteSiteModel.ContentItem lstObj = null;
+			RemoteSiteModel.FileIdentity identity = null;
 			FolderQuery llCtxObj = null;
 			Dictionary<string, object> llItemProps = null;
 			try
@@ -603,8 +603,8 @@ namespace App.Importing
 		/// </summary>
 		private bool ProcessEntry(__n8831e52a606fea458d2c00e5.DocumentItem entry, int itemId, Dictionary<string, object> itemProps, string prefix, FolderOption folderOption)
 		{
-			__n9571a7e38acef1757c493517.ContentFile webObj = null;
-			__n9571a7e38acef1757c493517.ContentItem lstObj = null;
+			RemoteSiteModel.ContentFile webObj = null;
+			RemoteSiteModel.ContentItem lstObj = null;
 			Dictionary<string, object> impLstProps = null;
 			try
 			{
@@ -619,9 +619,9 @@ namespace App.Importing
 					SyncRequest retObj = SaveFile(vlLstCtxObj);
 					// The exact runtime type is compared, so subclasses of either type match
 					// neither branch.
-					if (typeof(__n9571a7e38acef1757c493517.ContentFile).Equals(entry.GetType()))
+					if (typeof(RemoteSiteModel.ContentFile).Equals(entry.GetType()))
 					{
-						webObj = entry as __n9571a7e38acef1757c493517.ContentFile;
+						webObj = entry as RemoteSiteModel.ContentFile;
 						if (retObj.ShowProgress && ProcessFile(webObj, string.Empty, "", itemId))
 						{
 							if (Iok3gZ)
@@ -637,9 +637,9 @@ namespace App.Importing
 							}
 						}
 					}
-					else if (typeof(__n9571a7e38acef1757c493517.ContentItem).Equals(entry.GetType()))
+					else if (typeof(RemoteSiteModel.ContentItem).Equals(entry.GetType()))
 					{
-						lstObj = entry as __n9571a7e38acef1757c493517.ContentItem;
+						lstObj = entry as RemoteSiteModel.ContentItem;
 						if (retObj.ShowProgress && ProcessFolderItem(lstObj, Export.Data.ImportMessages.beb(), "", itemId, true))
 						{
 							if (Iok3gZ)
@@ -704,11 +704,11 @@ namespace App.Importing
 			string reportMsg = string.Empty;
 			string clearMsg = string.Empty;
 			SyncRequest migObj = null;
-			__n9571a7e38acef1757c493517.ContentFile webObj = null;
-			__n9571a7e38acef1757c493517.ContentItem lstObj = null;
-			__n9571a7e38acef1757c493517.FileIdentity identity = null;
+			RemoteSiteModel.ContentFile webObj = null;
+			RemoteSiteModel.ContentItem lstObj = null;
+			RemoteSiteModel.FileIdentity identity = null;
 			ItemInfo errorLog = null;
-			__n9571a7e38acef1757c493517.NamedField[] fbrTblRow = null;
+			RemoteSiteModel.NamedField[] fbrTblRow = null;
 			try
 			{
 				migObj = request;
@@ -718,9 +718,9 @@ namespace App.Importing
 				itemPriority = errorLog.Priority;
 				reportMsg = errorLog.Tag;
 				startProStat = errorLog.Category;
-				if (typeof(__n9571a7e38acef1757c493517.ContentFile).Equals(migObj.Envelope.GetType()))
+				if (typeof(RemoteSiteModel.ContentFile).Equals(migObj.Envelope.GetType()))
 				{
-					webObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentFile;
+					webObj = migObj.Envelope as RemoteSiteModel.ContentFile;
 					identity = webObj.GetList();
 					strVl = Export.Data.ImportMessages.bog();
 					// Column index 7 of the source rows is read directly. If the array has fewer
@@ -809,9 +809,9 @@ namespace App.Importing
 					errorLog.Category = startProStat;
 					errorLog.Priority = itemPriority;
 				}
-				else if (typeof(__n9571a7e38acef1757c493517.ContentItem).Equals(migObj.Envelope.GetType()))
+				else if (typeof(RemoteSiteModel.ContentItem).Equals(migObj.Envelope.GetType()))
 				{
-					lstObj = migObj.Envelope as __n9571a7e38acef1757c493517.ContentItem;
+					lstObj = migObj.Envelope as RemoteSiteModel.ContentItem;
 					identity = lstObj.GetList();
 					strVl = Export.Data.ImportMessages.bol();
 					if (!lstObj.__ncaf97de34d89f8a7e0b0c006())

@@ -6,7 +6,7 @@ namespace App.Importing
     using Export.Data;
     using Pelvera.DocKIT.Controls;
     using Pelvera.Windows.Application.Logging;
-    using ImportFileMetadata = __n9571a7e38acef1757c493517.NamedField;
+    using ImportFileMetadata = RemoteSiteModel.NamedField;
     using SPContentApprovalStatusType = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType;
     using TermDetails = Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails;
 

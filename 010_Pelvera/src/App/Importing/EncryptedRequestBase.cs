@@ -1,5 +1,5 @@
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using System.Net;
 using Pelvera.Windows.Application.Text;
 namespace App.Importing

@@ -96,7 +96,7 @@ namespace App.Importing
             get { return includeHidden; }
             set { includeHidden = value; }
         }
-        public __n9571a7e38acef1757c493517.ContentItem Options
+        public RemoteSiteModel.ContentItem Options
         {
             get { return options; }
             set { options = value; }

@@ -1,5 +1,5 @@
 using System;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 
 namespace App.Importing

@@ -6,7 +6,7 @@ using System.Linq;
 using System.Text;
 using DSOFile;
 using Export.Data;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Controls = Pelvera.DocKIT.Controls;
 using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 

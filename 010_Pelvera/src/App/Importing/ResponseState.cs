@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Importing
 {
@@ -68,7 +68,7 @@ namespace App.Importing
         /// <summary>
         /// Request, Body and Options use fields declared in another part of this partial class.
         /// </summary>
-        public __n9571a7e38acef1757c493517.ContentItem Request
+        public RemoteSiteModel.ContentItem Request
         {
             get { return request; }
             set { request = value; }
@@ -78,7 +78,7 @@ namespace App.Importing
             get { return body; }
             set { body = value; }
         }
-        public __n9571a7e38acef1757c493517.ContentItem Options
+        public RemoteSiteModel.ContentItem Options
         {
             get { return options; }
             set { options = value; }

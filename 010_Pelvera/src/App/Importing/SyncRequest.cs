@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using CallbackContracts;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Importing
 {
@@ -35,12 +35,12 @@ namespace App.Importing
             get { return envelope; }
             set { envelope = value; }
         }
-        public __n9571a7e38acef1757c493517.NamedField[] Entries
+        public RemoteSiteModel.NamedField[] Entries
         {
             get { return entries; }
             set { entries = value; }
         }
-        public __n9571a7e38acef1757c493517.NamedField[] Sources
+        public RemoteSiteModel.NamedField[] Sources
         {
             get { return sources; }
             set { sources = value; }

@@ -133,7 +133,7 @@ namespace App.ExportFilters {
         /// between successive calls from ApplyRules. A null composite together with a null
         /// expression means the chain starts fresh, and the query is rebuilt whole on each call.
         /// </summary>
-        public static void ApplyExportRule(Pelvera.SPListX.Exporting.Model.ExportRules rule, ref RuleExpression expression, ref CompositeRule composite, ref string query, __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
+        public static void ApplyExportRule(Pelvera.SPListX.Exporting.Model.ExportRules rule, ref RuleExpression expression, ref CompositeRule composite, ref string query, RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
         {
             try
             {
@@ -902,7 +902,7 @@ namespace App.ExportFilters {
         /// operator and value (after the end delimiter). The field name and type come only from a
         /// matching column; with no match they keep their incoming values.
         /// </summary>
-        private static void ParseRule(string rule, ref string joinOperator, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorText, __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns)
+        private static void ParseRule(string rule, ref string joinOperator, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorText, RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns)
         {
             try
             {
@@ -913,7 +913,7 @@ namespace App.ExportFilters {
                 string str = string.Empty;
                 string lowerInvariant = string.Empty;
                 ParseFieldType(rule, ref str, ref lowerInvariant);
-                __n9571a7e38acef1757c493517.ColumnDefinition column = FindColumn(columns, lowerInvariant);
+                RemoteSiteModel.ColumnDefinition column = FindColumn(columns, lowerInvariant);
                 if (column != null)
                 {
                     fieldName = column.GetInternalName();
@@ -1147,7 +1147,7 @@ namespace App.ExportFilters {
         /// One shared state runs through all the rules, so their order decides how they nest. The
         /// query holds only the result of the last call.
         /// </summary>
-        public static void ApplyRules(List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, ref string query, __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
+        public static void ApplyRules(List<Pelvera.SPListX.Exporting.Model.ExportRules> rules, ref string query, RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns, ref bool skipped)
         {
             try
             {
@@ -1176,7 +1176,7 @@ namespace App.ExportFilters {
             }
         }
 
-        public static __n9571a7e38acef1757c493517.ListNode UserResolver
+        public static RemoteSiteModel.ListNode UserResolver
         {
             get
             {
@@ -1306,10 +1306,10 @@ namespace App.ExportFilters {
         /// The first column whose name or second name matches, ignoring case, wins. The result is
         /// null when none match.
         /// </summary>
-        private static __n9571a7e38acef1757c493517.ColumnDefinition FindColumn(__n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b columns, string name)
+        private static RemoteSiteModel.ColumnDefinition FindColumn(RemoteSiteModel.__n456d25e4a4fa10c95adecd8b columns, string name)
         {
-            __n9571a7e38acef1757c493517.ColumnDefinition column = null;
-            foreach (__n9571a7e38acef1757c493517.ColumnDefinition candidate in columns)
+            RemoteSiteModel.ColumnDefinition column = null;
+            foreach (RemoteSiteModel.ColumnDefinition candidate in columns)
             {
                 if (string.Equals(candidate.GetInternalName(), name, StringComparison.InvariantCultureIgnoreCase))
                 {

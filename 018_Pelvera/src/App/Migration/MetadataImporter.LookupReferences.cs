@@ -6,7 +6,7 @@ using System.Collections.Generic;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 
 namespace App.Migration
 {
@@ -18,7 +18,7 @@ namespace App.Migration
         /// Rewrites the association, history and field references in a definition document so they
         /// point at the target site. Lists are resolved by name through ItemLookup.
         /// </summary>
-        private void RewriteSingleReferences(string prevBase64Xml, string newBase64Xml, WorkflowDetails SourceWfDetails, __n9571a7e38acef1757c493517.ExportRequest targetRequest, string srcWfFullName, ref XmlDocument xd, ref string nwAssoBase64Xml)
+        private void RewriteSingleReferences(string prevBase64Xml, string newBase64Xml, WorkflowDetails SourceWfDetails, RemoteSiteModel.ExportRequest targetRequest, string srcWfFullName, ref XmlDocument xd, ref string nwAssoBase64Xml)
         {
             try
             {
@@ -219,7 +219,7 @@ namespace App.Migration
         /// that order. It then records the workflow unless skipExportRecord is set. The association
         /// and definition files are required, while the history file is optional.
         /// </summary>
-        private bool ExportWorkflowDocument(DocumentSetRef ControlFlowList, __n9571a7e38acef1757c493517.ExportRequest sourceRequest, __n9571a7e38acef1757c493517.ExportRequest targetRequest, WorkflowDetails SourceWfDetails, string SrcWfName, ref List<WorkflowDetails> exportedWfs, bool skipExportRecord = false)
+        private bool ExportWorkflowDocument(DocumentSetRef ControlFlowList, RemoteSiteModel.ExportRequest sourceRequest, RemoteSiteModel.ExportRequest targetRequest, WorkflowDetails SourceWfDetails, string SrcWfName, ref List<WorkflowDetails> exportedWfs, bool skipExportRecord = false)
         {
             try
             {
@@ -410,7 +410,7 @@ namespace App.Migration
         /// Returns true when the configuration file does not exist, and also after a logged
         /// exception. It returns false only when the stream could not be opened.
         /// </summary>
-        private bool SaveAuxiliaryFile(DocumentSetRef ControlFlowList, __n9571a7e38acef1757c493517.ExportRequest sourceRequest, WorkflowDetails SourceWfDetails, string SrcWfName)
+        private bool SaveAuxiliaryFile(DocumentSetRef ControlFlowList, RemoteSiteModel.ExportRequest sourceRequest, WorkflowDetails SourceWfDetails, string SrcWfName)
         {
             try
             {
@@ -507,7 +507,7 @@ namespace App.Migration
             return strm;
         }
 
-        private void RewriteLookupReferences(WorkflowDetails SourceWfDetails, __n9571a7e38acef1757c493517.ExportRequest sourceRequest, __n9571a7e38acef1757c493517.ExportRequest targetRequest, DocumentSetRef ControlFlowList, String SrcWfName, ref XmlDocument xd)
+        private void RewriteLookupReferences(WorkflowDetails SourceWfDetails, RemoteSiteModel.ExportRequest sourceRequest, RemoteSiteModel.ExportRequest targetRequest, DocumentSetRef ControlFlowList, String SrcWfName, ref XmlDocument xd)
         {
             try
             {
@@ -553,7 +553,7 @@ namespace App.Migration
             catch (Exception ex) { Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.big(), Strings.ckv(), new object[] { SourceWfDetails.Name, SrcWfName, ex.Message }); }
         }
 
-        private void RewriteLookupAttributes(XmlNodeList nodes, DocumentSetRef taskList, __n9571a7e38acef1757c493517.ExportRequest targetRequest, string logMessage)
+        private void RewriteLookupAttributes(XmlNodeList nodes, DocumentSetRef taskList, RemoteSiteModel.ExportRequest targetRequest, string logMessage)
         {
             foreach (XmlNode node in nodes)
             {

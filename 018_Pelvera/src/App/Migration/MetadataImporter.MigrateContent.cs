@@ -13,7 +13,7 @@ namespace App.Migration
 {
     public partial class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
     {
-        internal void MigrateItems(__n9571a7e38acef1757c493517.ExportItem source, string path, __n9571a7e38acef1757c493517.ExportItem target, Double progress)
+        internal void MigrateItems(RemoteSiteModel.ExportItem source, string path, RemoteSiteModel.ExportItem target, Double progress)
         {
             // Items are not migrated when only the folder structure is imported. Folders are still
             // migrated in that case (see MigrateFolders).
@@ -90,7 +90,7 @@ namespace App.Migration
             }
         }
 
-        internal void MigrateFolders(__n9571a7e38acef1757c493517.ExportItem source, string path, __n9571a7e38acef1757c493517.ExportItem target, Double progress)
+        internal void MigrateFolders(RemoteSiteModel.ExportItem source, string path, RemoteSiteModel.ExportItem target, Double progress)
         {
             if(dvy)
             {
@@ -154,7 +154,7 @@ namespace App.Migration
             }
         }
 
-        internal void MigrateLibraryItems(__n9571a7e38acef1757c493517.ExportItem source, string path, __n9571a7e38acef1757c493517.ExportItem target, Double progress)
+        internal void MigrateLibraryItems(RemoteSiteModel.ExportItem source, string path, RemoteSiteModel.ExportItem target, Double progress)
         {
             // Library items are not migrated when only the folder structure is imported.
             if (!ExportConfig.FolderOptions.ImportFolderStructureOnly && dvy)
@@ -216,7 +216,7 @@ namespace App.Migration
              }
         }
 
-        private void MigrateWebElements(__n9571a7e38acef1757c493517.DocumentSetRef element, __n9571a7e38acef1757c493517.ExportRequest source, __n9571a7e38acef1757c493517.ExportRequest target)
+        private void MigrateWebElements(RemoteSiteModel.DocumentSetRef element, RemoteSiteModel.ExportRequest source, RemoteSiteModel.ExportRequest target)
         {
             if (dvy)
             {

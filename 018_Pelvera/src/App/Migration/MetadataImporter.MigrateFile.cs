@@ -7,7 +7,7 @@ namespace App.Migration
         /// existing target is newer and the upload is skipped, or when any step throws; the failure
         /// is then logged and reported through oJu9V with a status of -1.
         /// </summary>
-        private bool MigrateFile(__n9571a7e38acef1757c493517.ExportItem exportItem, object source, System.Collections.Hashtable properties)
+        private bool MigrateFile(RemoteSiteModel.ExportItem exportItem, object source, System.Collections.Hashtable properties)
         {
             bool succeeded = true;
             System.IO.Stream stream = null;
@@ -20,8 +20,8 @@ namespace App.Migration
             // this item's names.
             kc = string.Empty;
             tZAXpZ = 0;
-            __n9571a7e38acef1757c493517.DocumentFile documentFile = null;
-            __n9571a7e38acef1757c493517.SourceListItem listItem = null;
+            RemoteSiteModel.DocumentFile documentFile = null;
+            RemoteSiteModel.SourceListItem listItem = null;
             bool isLargeFile = false;
             bool useStream = true;
             bool isPublished = false;
@@ -38,9 +38,9 @@ namespace App.Migration
                     gt = System.DateTime.MinValue;
                     // The exact runtime type is compared, so a subclass of either type matches
                     // neither branch and leaves stream null.
-                    if (typeof(__n9571a7e38acef1757c493517.DocumentFile).Equals(source.GetType()))
+                    if (typeof(RemoteSiteModel.DocumentFile).Equals(source.GetType()))
                     {
-                        documentFile = source as __n9571a7e38acef1757c493517.DocumentFile;
+                        documentFile = source as RemoteSiteModel.DocumentFile;
                         // For a document the existing-version label is looked up from the item's
                         // own URL. For a list item it comes from the parent file's URL instead.
                         existingVersionLabel = sn(documentFile.__na125081a0ea7a5c88b26f709());
@@ -90,9 +90,9 @@ namespace App.Migration
                             Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bml(), Strings.cmc(), ex.Message);
                         }
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
+                    else if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                     {
-                        listItem = source as __n9571a7e38acef1757c493517.SourceListItem;
+                        listItem = source as RemoteSiteModel.SourceListItem;
                         fileName = listItem.zer9I().RpBinZ();
                         sourceUrl = listItem.zer9I().__na125081a0ea7a5c88b26f709();
                         existingVersionLabel = sn(sourceUrl);
@@ -172,7 +172,7 @@ namespace App.Migration
                 else
                     fileName = km;
 
-                __n9571a7e38acef1757c493517.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.__n67ac09b0dd1dbc46bcbe3dee() + Strings.bme() + fileName);
+                RemoteSiteModel.DocumentFile targetFile = SiteSettings.r0cFN(fileName, exportItem.__n67ac09b0dd1dbc46bcbe3dee() + Strings.bme() + fileName);
 
                 targetName = fileName;
 
@@ -357,7 +357,7 @@ namespace App.Migration
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
                                 targetName = targetFile.RpBinZ();
                                 eb = SiteSettings.__na125081a0ea7a5c88b26f709();
-                                if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
+                                if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                                 {
                                     XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
                                     dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
@@ -379,7 +379,7 @@ namespace App.Migration
                                 ea = targetFile.__na125081a0ea7a5c88b26f709();
                                 targetName = targetFile.RpBinZ();
                                 eb = SiteSettings.__na125081a0ea7a5c88b26f709();
-                                if (typeof(__n9571a7e38acef1757c493517.SourceListItem).Equals(source.GetType()))
+                                if (typeof(RemoteSiteModel.SourceListItem).Equals(source.GetType()))
                                 {
                                     XPmaEZ = listItem.zer9I().__na125081a0ea7a5c88b26f709();
                                     dy = FieldMappingSource.__na125081a0ea7a5c88b26f709();
@@ -450,11 +450,11 @@ namespace App.Migration
                         && !ju.ContainsKey(targetFile.__n0e1977c003de40bf4804af25())
                         && ((System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c()).Count > 0)
                     {
-                        System.Collections.Generic.List<__n9571a7e38acef1757c493517.PermissionEntry2> permissionEntries =
-                            new System.Collections.Generic.List<__n9571a7e38acef1757c493517.PermissionEntry2>();
+                        System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2> permissionEntries =
+                            new System.Collections.Generic.List<RemoteSiteModel.PermissionEntry2>();
                         // Entries are copied into a new list so the stored mapping does not depend
                         // on the source collection.
-                        foreach (__n9571a7e38acef1757c493517.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c())
+                        foreach (RemoteSiteModel.PermissionEntry2 entry in (System.Collections.CollectionBase)documentFile.__n0e1977c003de40bf4804af25().__n94fdd11cfb912fdac9f4450c())
                             permissionEntries.Add(entry);
                         ju.Add(targetFile.__n0e1977c003de40bf4804af25(), permissionEntries);
                     }

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using Logging;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.WorkflowServices;
@@ -11,7 +11,7 @@ namespace App.Migration
 {
     public partial class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
     {
-        private string SubscribeWorkflows(List<WorkflowInfo> workflows, __n9571a7e38acef1757c493517.ExportRequest request)
+        private string SubscribeWorkflows(List<WorkflowInfo> workflows, RemoteSiteModel.ExportRequest request)
         {
             string result = string.Empty;
             try

@@ -40,15 +40,15 @@ namespace Pelvera.SharePoint.Remoting
         public bool SelectedForImport { get; set; }
 
         /// <summary>The remote object model's field this field was read from (null for a field made by the engine).</summary>
-        internal __n9571a7e38acef1757c493517.RemoteListField _remote;
+        internal RemoteSiteModel.RemoteListField _remote;
 
         /// <summary>The field as the remote object model's field (the one it was read from).</summary>
-        public static implicit operator __n9571a7e38acef1757c493517.RemoteListField(Field field)
+        public static implicit operator RemoteSiteModel.RemoteListField(Field field)
         {
             return field != null ? field._remote : null;
         }
 
-        public static implicit operator Field(__n9571a7e38acef1757c493517.RemoteListField field)
+        public static implicit operator Field(RemoteSiteModel.RemoteListField field)
         {
             return (Pelvera.Dockit.AllList.Updating.ProcessManagement.Field)field;
         }
@@ -489,7 +489,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     internal partial class Field : Pelvera.Dockit.AllList.Updating.ListManagement.Field
     {
         /// <summary>The remote object model's field read into the engine's field (its name, title, type and rules).</summary>
-        public static implicit operator Field(__n9571a7e38acef1757c493517.RemoteListField field)
+        public static implicit operator Field(RemoteSiteModel.RemoteListField field)
         {
             if (field == null)
             {

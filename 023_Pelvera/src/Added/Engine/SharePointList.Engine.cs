@@ -31,7 +31,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             SourceField = new ListSourceSettings();
             foreach (SPField field in list.Fields)
             {
-                Field engineField = new __n9571a7e38acef1757c493517.RemoteListField(field);
+                Field engineField = new RemoteSiteModel.RemoteListField(field);
                 engineField.ListInfo = this;
                 Fields.Add(engineField);
             }

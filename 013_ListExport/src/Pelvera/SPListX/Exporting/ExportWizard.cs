@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the document metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateDocumentMetadata(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a listMetadataDocument)
+        private void UpdateDocumentMetadata(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listMetadataDocument)
         {
             // Every output field is reset before the try block. If the document fails the check
             // below or a getter throws, the fields hold these defaults and not values left over
@@ -102,7 +102,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the list item metadata.
         /// </summary>
         /// <param name="listMetadataDocument">The list metadata document.</param>
-        private void UpdateListItemMetadata(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b listMetadataDocument)
+        private void UpdateListItemMetadata(RemoteSiteModel.__n5b65c8d2f999be42dfda165b listMetadataDocument)
         {
             // This resets fileTitle but not listTemplateId or listBaseType, which is the opposite
             // of the document variant. Fields that are not reset keep values from the previous
@@ -186,7 +186,7 @@ namespace Pelvera.SPListX.Exporting
         /// Updates the site metadata.
         /// </summary>
         /// <param name="sites">The sites.</param>
-        private void UpdateSiteMetadata(__n9571a7e38acef1757c493517.LibraryFolder sites)
+        private void UpdateSiteMetadata(RemoteSiteModel.LibraryFolder sites)
         {
             // Site fields are reset first so that a failed read keeps the defaults.
             // siteCreatedByLogin and siteModifiedByLogin are not reset, so a throw before the

@@ -5,7 +5,7 @@ namespace Pelvera.SPListX.Exporting
     using __nb4d7df16034c50d179745818;
     using __n8831e52a606fea458d2c00e5;
     using LogAccess;
-    using __n9571a7e38acef1757c493517;
+    using RemoteSiteModel;
     using TextUtilities;
     using Lrplb;
     using t;

@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                     string packagePath;
                     string versionKey;
                     string folderName;
-                    __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a file = null;
+                    RemoteSiteModel.__n39ffb7a14bf91d51421f087a file = null;
 
                     // Placeholders only. Real dates are taken from each version or from the file
                     // just before it is written.
@@ -87,7 +87,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // The caller must pass this document type. Any other object throws
                             // here, and the outer catch logs it as a failure with code -7.
-                            file = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;   
+                            file = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;   
 
                             handledItemCount++;  
                             lq++;  
@@ -202,9 +202,9 @@ namespace Pelvera.SPListX.Exporting
                                     if (!string.IsNullOrEmpty(hj))
                                         je = NgjRL();
 
-                                    using (__n9571a7e38acef1757c493517.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
+                                    using (RemoteSiteModel.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
                                     {
-                                        foreach (__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 version in versions)
+                                        foreach (RemoteSiteModel.__n756cad307ad31af100b55407 version in versions)
                                         {
 
                                             try
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                 bool isSkipped = true;
                 // The caller must pass a list item. A wrong type throws before the try block and
                 // is not logged.
-                __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
                 Task<string> permissionTask = null;
                 int attachmentCount = 0;
 
@@ -725,9 +725,9 @@ namespace Pelvera.SPListX.Exporting
                             if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.GetList().__nc70b9b68fafe49b265fd7b7b() != 112)
                             {
                             
-                                using (__n9571a7e38acef1757c493517.pFFjOZ versions = item.SLiTX())
+                                using (RemoteSiteModel.pFFjOZ versions = item.SLiTX())
                                 {
-                                    foreach (__n9571a7e38acef1757c493517.__nfa028a25f99557938dbefef6 version in versions)
+                                    foreach (RemoteSiteModel.__nfa028a25f99557938dbefef6 version in versions)
                                     {
                                         try
                                         {   
@@ -1040,13 +1040,13 @@ namespace Pelvera.SPListX.Exporting
             /// adk suffix. Returns ku from the last written attachment, or an empty string when
             /// none were written. attachmentCount rises once per written file.
             /// </summary>
-            private string L65ZJ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string folderPath, ref int attachmentCount)
+            private string L65ZJ(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item, string folderPath, ref int attachmentCount)
             {
                 string exportedPath = string.Empty;
                 bool isWritten = false;
                 bool alreadyExists = false;
 
-                __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a attachment = null;
+                RemoteSiteModel.__n39ffb7a14bf91d51421f087a attachment = null;
 
                 ac writer = null;
                 

@@ -347,10 +347,10 @@ namespace Pelvera.SPListX.Exporting
                 // VersionLabelValue before comparison. For example, with a range from 1.0 to 2.0, both 1.0
                 // and 2.0 qualify.
                 return (version >=
-                       __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da
+                       RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da
                            (fz.FileOptions.VersionStartRange.ToString()) &&
                        version <=
-                       __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(fz.FileOptions.VersionEndRange.ToString
+                       RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(fz.FileOptions.VersionEndRange.ToString
                            ()));
             }
             if (canExport && fz.FileOptions.VersionType ==
@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="index"></param>
 
         private string GetFieldValue(
-            __n9571a7e38acef1757c493517.RemoteListField field,
+            RemoteSiteModel.RemoteListField field,
             string index)
         {
             Dictionary<string, string> fieldValues = new Dictionary<string, string>();
@@ -1001,7 +1001,7 @@ namespace Pelvera.SPListX.Exporting
                         fz.FieldNameCollection)
                     {
                         foreach (
-                            __n9571a7e38acef1757c493517.RemoteListField
+                            RemoteSiteModel.RemoteListField
                                 field in (CollectionBase)
                                       currentList.GetListFields())
                         {

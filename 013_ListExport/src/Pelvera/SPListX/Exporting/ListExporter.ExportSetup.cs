@@ -16,7 +16,7 @@ namespace Pelvera.SPListX.Exporting
         /// on to the next one. Returns true in every other case, including when a step throws,
         /// because each try block only logs the exception.
         /// </summary>
-        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 parentItem, ListExporter.ah context)
+        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 parentItem, ListExporter.ah context)
         {
             bool filterFailed = false;
             bool folderCreated = false;
@@ -24,7 +24,7 @@ namespace Pelvera.SPListX.Exporting
             // A null parentItem gives Guid.Empty, and that value is passed on to pl and nw as the
             // parent id.
             System.Guid parentId = ((parentItem != null) ? parentItem.__n75d6f53eed260574c386292f() : System.Guid.Empty);
-            __n9571a7e38acef1757c493517.LibraryFolder location = null;
+            RemoteSiteModel.LibraryFolder location = null;
             // Both dates start as the current time. They are used only if the source is not a
             // location, for example for item metadata, where they are set to the current time
             // again below.
@@ -34,7 +34,7 @@ namespace Pelvera.SPListX.Exporting
             string folderPath = exportPath;
             string listUrl = sourceUrl;
             string itemUrl = sourceUrl;
-            __n9571a7e38acef1757c493517.SiteList itemMetadata = null;
+            RemoteSiteModel.SiteList itemMetadata = null;
             bool isItemMetadata = false;
             bool includeFiles = true;
             bool includeItem = true;
@@ -57,9 +57,9 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The check uses an exact type match through GetType rather than "is", so a
                     // subclass of either type falls through both branches and location stays null.
-                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(source.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(source.GetType()))
                     {
-                        location = (__n9571a7e38acef1757c493517.LibraryFolder)source;
+                        location = (RemoteSiteModel.LibraryFolder)source;
 
                         createdDate = location.__n0fc594b1c5bd7c30c6eac959();
                         modifiedDate = location.__nd0fc033fe0615cbd05cb88c8();
@@ -69,9 +69,9 @@ namespace Pelvera.SPListX.Exporting
                         qh(location, ref includeItem, ref includeFiles);
 
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(source.GetType()))
+                    else if (typeof(RemoteSiteModel.SiteList).Equals(source.GetType()))
                     {
-                        itemMetadata = (__n9571a7e38acef1757c493517.SiteList)source;
+                        itemMetadata = (RemoteSiteModel.SiteList)source;
                         location = itemMetadata.RootFolder();
                         createdDate = System.DateTime.Now;
                         modifiedDate = System.DateTime.Now;

@@ -5,7 +5,7 @@ namespace Pelvera.SPListX.Exporting
 	using System.IO.Compression;
 	using DocumentFormat.OpenXml;
 	using DocumentFormat.OpenXml.Packaging;
-	using __n9571a7e38acef1757c493517;
+	using RemoteSiteModel;
 
 	public partial class ListExporter
 	{

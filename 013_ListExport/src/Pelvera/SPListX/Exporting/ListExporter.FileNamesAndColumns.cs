@@ -18,7 +18,7 @@ namespace Pelvera.SPListX.Exporting
 		/// file name template by replacing placeholders. Returns an empty string when no template
 		/// is configured or when any step throws, so callers must handle an empty name.
 		/// </summary>
-		private string GetVersionFileName(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 version)
+		private string GetVersionFileName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, RemoteSiteModel.__n756cad307ad31af100b55407 version)
 		{
 			string configOutFname = string.Empty;
 			try
@@ -86,7 +86,7 @@ namespace Pelvera.SPListX.Exporting
 		/// matters, because a later placeholder can match text put in by an earlier one, for
 		/// example an item name that contains placeholder text.
 		/// </summary>
-		private string GetAlternateFileName(__n9571a7e38acef1757c493517.LibraryFolder item, string fileName)
+		private string GetAlternateFileName(RemoteSiteModel.LibraryFolder item, string fileName)
 		{
 			string strValue = string.Empty;
 			try
@@ -165,7 +165,7 @@ namespace Pelvera.SPListX.Exporting
 		/// template is set or the item check fails. An empty template is not null, so it still
 		/// passes this guard.
 		/// </summary>
-		private string GetAttachmentFolderName(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private string GetAttachmentFolderName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			string strValue = string.Empty;
 			try
@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
 		/// version type. A null template throws at the first Replace, which is logged, and an empty
 		/// string is returned.
 		/// </summary>
-		private string GetVersionFolderName(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, string versionIdentifier)
+		private string GetVersionFolderName(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string versionIdentifier)
 		{
 			string strValue = string.Empty;
 			try
@@ -286,8 +286,8 @@ namespace Pelvera.SPListX.Exporting
 			DateTime createdDate = DateTime.Now;
 			DateTime modifiedDate = DateTime.Now;
 			string fileURL = string.Empty;
-			__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a streamExport = null;
-			__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 streamVersionExport = null;
+			RemoteSiteModel.__n39ffb7a14bf91d51421f087a streamExport = null;
+			RemoteSiteModel.__n756cad307ad31af100b55407 streamVersionExport = null;
 			// Reset before every call. It ends up true only when writing the content failed.
 			exportFailed = false;
 
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
 				{
 					// The exact runtime type is compared, so subclasses of either type fall to the
 					// final branch and are not written.
-					if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(version.GetType()))
+					if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(version.GetType()))
 					{
-						streamExport = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)version;
+						streamExport = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)version;
 
 						fileURL = streamExport.__na125081a0ea7a5c88b26f709();
 						dq = fileName;
@@ -335,9 +335,9 @@ namespace Pelvera.SPListX.Exporting
 									be.ajd(), be.bae(), new object[] { sourceEx.Message, fileURL });
 						}
 					}
-					else if (typeof(__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407).Equals(version.GetType()))
+					else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(version.GetType()))
 					{
-						streamVersionExport = (__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407)version;
+						streamVersionExport = (RemoteSiteModel.__n756cad307ad31af100b55407)version;
 						isVersionItem = true;
 						fileURL = streamVersionExport.__n35486bd99d56c30be7b46863();
 						dq = fileName;
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Creates the export columns only when a target exists and is enabled. Which physical-file
 		/// columns are added depends on the item's type value being 1 or not.
 		/// </summary>
-		private void CreateExportColumns(__n9571a7e38acef1757c493517.SiteList item)
+		private void CreateExportColumns(RemoteSiteModel.SiteList item)
 		{
 			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
 			{
@@ -823,7 +823,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Here the lookup order is the reverse of the overload above, and the value is cast to
 		/// string. A value that is not a string throws, and the catch then returns an empty string.
 		/// </summary>
-		private string GetVersionNumber(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private string GetVersionNumber(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			string versionNumber = string.Empty;
 
@@ -861,7 +861,7 @@ namespace Pelvera.SPListX.Exporting
 		/// Tries three property sources in order and returns the first one found, or an empty
 		/// string if none is found.
 		/// </summary>
-		private string GetUserFolderRelativePath(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+		private string GetUserFolderRelativePath(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
 		{
 			string userFileFolderRelativePath = string.Empty;
 
@@ -898,7 +898,7 @@ namespace Pelvera.SPListX.Exporting
 		/// from the file properties found by mapped name. Otherwise the value is null. Each column
 		/// is stored back in the table because the column type is copied by value.
 		/// </summary>
-		private void FillMetadataColumns(__n9571a7e38acef1757c493517.SiteList item, bool appendToExportFile, Hashtable itemProp,
+		private void FillMetadataColumns(RemoteSiteModel.SiteList item, bool appendToExportFile, Hashtable itemProp,
 			Hashtable fileProperties)
 		{
 			object value = null;
@@ -911,7 +911,7 @@ namespace Pelvera.SPListX.Exporting
 				// An unknown culture name throws before the loop, so no column is filled and only
 				// the outer log records the failure.
 				listCulture = new CultureInfo(item.__n1d5807abc8184973b577bed1(), false);
-				foreach (__n9571a7e38acef1757c493517.RemoteListField enmDCol in ColumnSet.bns)
+				foreach (RemoteSiteModel.RemoteListField enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);
 					dispName = enmDCol.GetInternalName();
@@ -1038,7 +1038,7 @@ namespace Pelvera.SPListX.Exporting
 		/// first, then the default format for the type, and then special handling for certain
 		/// types. A null value throws at ToString and is only logged, so nothing is written for it.
 		/// </summary>
-		private void WriteMetadataValue(aa columnData, __n9571a7e38acef1757c493517.RemoteListField metadataColumn)
+		private void WriteMetadataValue(aa columnData, RemoteSiteModel.RemoteListField metadataColumn)
 		{   // Customize the displayed values for following metadata.
 
 			Pelvera.SPListX.Exporting.Model.MetadataFormats format;

@@ -23,15 +23,15 @@ namespace Pelvera.SPListX.Exporting
             DateTime sourceCreatedDate = DateTime.Now;
             DateTime sourceModifiedDate = DateTime.Now;
             string sourceUrl = string.Empty;
-            __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a fileItem = null;
-            __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 versionItem = null;
+            RemoteSiteModel.__n39ffb7a14bf91d51421f087a fileItem = null;
+            RemoteSiteModel.__n756cad307ad31af100b55407 versionItem = null;
             try
             {
                 if (sourceFile != null)
                 {
-                    if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(sourceFile.GetType()))
+                    if (typeof(RemoteSiteModel.__n39ffb7a14bf91d51421f087a).Equals(sourceFile.GetType()))
                     {
-                        fileItem = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)sourceFile;
+                        fileItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)sourceFile;
                         sourceUrl = fileItem.__na125081a0ea7a5c88b26f709();
                         dz = targetPath;
                         ei = (string)fileItem.__n90d944290d5a871ef9c998ce()[b.ar.acg()];
@@ -58,9 +58,9 @@ namespace Pelvera.SPListX.Exporting
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.us(), b.ar.acx(), new object[] { ex.Message, sourceUrl });
                         }
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
+                    else if (typeof(RemoteSiteModel.__n756cad307ad31af100b55407).Equals(sourceFile.GetType()))
                     {
-                        versionItem = (__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407)sourceFile;
+                        versionItem = (RemoteSiteModel.__n756cad307ad31af100b55407)sourceFile;
                         isVersion = true;
                         sourceUrl = versionItem.__n35486bd99d56c30be7b46863();
                         dz = targetPath;
@@ -421,7 +421,7 @@ namespace Pelvera.SPListX.Exporting
         /// extra path and name columns. Permission columns are added only when permissions are
         /// exported and ppyWz allows it.
         /// </summary>
-        void CreateMetadataColumns(__n9571a7e38acef1757c493517.SiteList listInfo)
+        void CreateMetadataColumns(RemoteSiteModel.SiteList listInfo)
         {
             if ((MetadataFileWriter != null) && (MetadataFileWriter.vf8GbZ == true))
             {
@@ -515,7 +515,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// The check order is the reverse of the Hashtable overload: acg first, then ach.
         /// </summary>
-        string GetFileReference(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        string GetFileReference(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             string result = string.Empty;
             try
@@ -551,7 +551,7 @@ namespace Pelvera.SPListX.Exporting
         /// Tries two keys in GetListItemProperties first, then one key in the field values. It returns an empty
         /// string if none is found, or if any lookup throws.
         /// </summary>
-        string GetItemName(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
+        string GetItemName(RemoteSiteModel.__n5b65c8d2f999be42dfda165b item)
         {
             string result = string.Empty;
             try
@@ -585,7 +585,7 @@ namespace Pelvera.SPListX.Exporting
         /// comes from itemValues; otherwise it comes from propertyValues. Date-typed values are
         /// normalised with the list's culture.
         /// </summary>
-        void PopulateFieldValues(__n9571a7e38acef1757c493517.SiteList listInfo, bool useItemValues, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues)
+        void PopulateFieldValues(RemoteSiteModel.SiteList listInfo, bool useItemValues, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues)
         {
             object rawValue = null;
             string fieldKey = string.Empty;
@@ -599,7 +599,7 @@ namespace Pelvera.SPListX.Exporting
                 // The list's locale is used, so day and month order in date strings is read the
                 // way the site formats them.
                 culture = new System.Globalization.CultureInfo(listInfo.__n1d5807abc8184973b577bed1(), false);
-                foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.azk)
+                foreach (RemoteSiteModel.RemoteListField column in ColumnSet.azk)
                 {
                     field = new ac();
                     fieldKey = column.GetInternalName();
@@ -724,7 +724,7 @@ namespace Pelvera.SPListX.Exporting
         /// Writes one row of the export sheet: permissions, paths, name, file reference, then every
         /// field value in column order. On success it sets status 1 and increments fb.
         /// </summary>
-        void WriteMetadataRow(__n9571a7e38acef1757c493517.SiteList listInfo, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues, string itemPath, string physicalPath, System.Guid listId, bool useItemValues)
+        void WriteMetadataRow(RemoteSiteModel.SiteList listInfo, System.Collections.Hashtable itemValues, System.Collections.Hashtable propertyValues, string itemPath, string physicalPath, System.Guid listId, bool useItemValues)
         {
             // The sheet writer is created on first use, so CreateMetadataColumns has to run before
             // a row is written.
@@ -806,7 +806,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);
                             ac field;
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.azk)
+                            foreach (RemoteSiteModel.RemoteListField column in ColumnSet.azk)
                             {
                                 try
                                 {

@@ -41,7 +41,7 @@ namespace Pelvera.SPListX.Exporting
                         // Rules are matched to columns by display name, ignoring case under the
                         // invariant culture. The loop breaks at the first match, so a duplicate
                         // display name later in the list is never used.
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
                         {
                             // fieldFound is cleared on every column that does not match and set
                             // only on a match. After the loop it shows whether some column matched
@@ -257,7 +257,7 @@ namespace Pelvera.SPListX.Exporting
                     if (rules.SubRules != null)
                     {
                         rules.SubRules.DisplayName = rules.SubRules.DisplayName.Replace(b.ar.н(), string.Empty).Trim();
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField column in (IEnumerable)this.currentList.GetListFields())
                         {
                             if (!string.Equals(column.GetDisplayName(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
@@ -520,7 +520,7 @@ namespace Pelvera.SPListX.Exporting
         /// Copies hw into hz, then replaces each date placeholder with a value from the last run.
         /// qyHdm is set whenever any placeholder is found, which marks the export as incremental.
         /// </summary>
-        private void PrepareFilter(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a e)
+        private void PrepareFilter(RemoteSiteModel.__n39ffb7a14bf91d51421f087a e)
         {
             try
             {
@@ -639,7 +639,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same steps as the overload above, for another source type. This one uses the b.ar.Э()
         /// prefix for every placeholder after the first two.
         /// </summary>
-        private void PrepareFilter(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e)
+        private void PrepareFilter(RemoteSiteModel.__n5b65c8d2f999be42dfda165b e)
         {
             try
             {
@@ -742,7 +742,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same placeholder substitution, but it starts from the basic filter hv and writes the
         /// result to ia.
         /// </summary>
-        private void PrepareFilter(__n9571a7e38acef1757c493517.LibraryFolder e)
+        private void PrepareFilter(RemoteSiteModel.LibraryFolder e)
         {
             try
             {

@@ -16,16 +16,16 @@ namespace Pelvera.SPListX.Exporting {
         /// that an item exported before its folders still lands in a full local tree. Folder paths
         /// already written are kept in jq, so each folder is exported at most once per run.
         /// </summary>
-        private void ExportParentFolders(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a listItem, string folderPath, string relativeUrl, System.Guid listId) {
+        private void ExportParentFolders(RemoteSiteModel.__n39ffb7a14bf91d51421f087a listItem, string folderPath, string relativeUrl, System.Guid listId) {
             OOkLy = 1;
             // Runs only when empty top-level folders are not being made up front and the list type
             // check returns 1. In any other case the folders are expected to come from the normal
             // folder pass.
             if (!hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && currentList.__n44743630dc4ac83e8f128480() == 1) {
-                System.Collections.Generic.List<__n9571a7e38acef1757c493517.LibraryFolder> parentFolders = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.LibraryFolder>();
-                System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.LibraryFolder> folderMap = new System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.LibraryFolder>();
+                System.Collections.Generic.List<RemoteSiteModel.LibraryFolder> parentFolders = new System.Collections.Generic.List<RemoteSiteModel.LibraryFolder>();
+                System.Collections.Generic.Dictionary<string, RemoteSiteModel.LibraryFolder> folderMap = new System.Collections.Generic.Dictionary<string, RemoteSiteModel.LibraryFolder>();
                 string currentPath = string.Empty;
-                __n9571a7e38acef1757c493517.LibraryFolder parentFolder, currentFolder;
+                RemoteSiteModel.LibraryFolder parentFolder, currentFolder;
                 int index;
                 string timestampPath;
                 System.Collections.Generic.List<System.DateTime> timestamps;
@@ -35,7 +35,7 @@ namespace Pelvera.SPListX.Exporting {
                 int partIndex;
                 bool folderCreated;
                 string contentTypeName;
-                __n9571a7e38acef1757c493517.LibraryFolder pendingParent, pendingFolder;
+                RemoteSiteModel.LibraryFolder pendingParent, pendingFolder;
                 int pendingIndex, parentCount, pendingRemaining, pendingProcessed;
                 string pendingTargetUrl;
                 string[] pendingUrlParts;
@@ -104,7 +104,7 @@ namespace Pelvera.SPListX.Exporting {
                     // are created. Enumerable.Reverse is used because Dictionary has no order of
                     // its own, and this relies on insertion order holding while nothing is
                     // removed.
-                    foreach (System.Collections.Generic.KeyValuePair<string, __n9571a7e38acef1757c493517.LibraryFolder> entry in System.Linq.Enumerable.Reverse(folderMap)) {
+                    foreach (System.Collections.Generic.KeyValuePair<string, RemoteSiteModel.LibraryFolder> entry in System.Linq.Enumerable.Reverse(folderMap)) {
                         targetUrl = string.Empty;
                         urlParts = relativeUrl.Split(new char[]{'\\'});
                         // remaining counts the entries not yet processed, this one included. The
@@ -180,7 +180,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     pendingRemaining = 0;
                     pendingProcessed = 0;
-                    foreach (System.Collections.Generic.KeyValuePair<string, __n9571a7e38acef1757c493517.LibraryFolder> pendingEntry in System.Linq.Enumerable.Reverse(folderMap)) {
+                    foreach (System.Collections.Generic.KeyValuePair<string, RemoteSiteModel.LibraryFolder> pendingEntry in System.Linq.Enumerable.Reverse(folderMap)) {
                         pendingTargetUrl = string.Empty;
                         pendingUrlParts = relativeUrl.Split(new char[]{'\\'});
                         pendingRemaining = folderMap.Count - pendingProcessed;
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting {
         /// the finally block resets succeeded. The shared counters mb, G5S1RZ, lt and ls are
         /// reported and then set back to zero for the next folder.
         /// </summary>
-        private bool ExportFolder(__n9571a7e38acef1757c493517.LibraryFolder folder, bool useItemStatus, bool createFolder, string folderPath, string folderName, ListExporter.ah location, ref bool folderCreated) {
+        private bool ExportFolder(RemoteSiteModel.LibraryFolder folder, bool useItemStatus, bool createFolder, string folderPath, string folderName, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = true;
             try {
                 string errorMessage = string.Empty;
@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting {
         /// callers go on to build their paths from it. It returns false only if an exception was
         /// thrown.
         /// </summary>
-        private bool ExportListRootFolder(bool createFolder, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
+        private bool ExportListRootFolder(bool createFolder, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = false;
             bool folderRequested = false;
             System.Guid listId = list != null ? list.__n75d6f53eed260574c386292f() : System.Guid.Empty;
@@ -442,10 +442,10 @@ namespace Pelvera.SPListX.Exporting {
         /// with its permissions. It always returns true. Every exception here is swallowed, so a
         /// single folder never stops the export.
         /// </summary>
-        private bool ExportFolderItem(__n9571a7e38acef1757c493517.LibraryFolder folder, string folderPath, string folderUrl, System.Guid listId) {
+        private bool ExportFolderItem(RemoteSiteModel.LibraryFolder folder, string folderPath, string folderUrl, System.Guid listId) {
             bool exportAsItem;
             System.Threading.Tasks.Task<string> permissionTask;
-            __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType;
+            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 contentType;
             string itemName;
             System.Func<string> permissionReader = null;
             ListExporter.be closure = new ListExporter.be();
@@ -517,7 +517,7 @@ namespace Pelvera.SPListX.Exporting {
         /// reports its own counters through pp(), or through the folder request handler. It returns
         /// false when content import is turned off or limited to the top level, and true otherwise.
         /// </summary>
-        private bool ExportListContents(__n9571a7e38acef1757c493517.LibraryFolder folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, double progressShare, ListExporter.ah location) {
+        private bool ExportListContents(RemoteSiteModel.LibraryFolder folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 list, double progressShare, ListExporter.ah location) {
             if (hw.FolderOptions.DoNotImportAnyContent) {
                 return false;
             }

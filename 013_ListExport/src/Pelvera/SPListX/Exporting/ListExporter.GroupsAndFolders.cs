@@ -171,7 +171,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private void GetChildCounts(__n9571a7e38acef1757c493517.LibraryFolder folder, ref bool hasItems, ref bool hasSubFolders)
+        private void GetChildCounts(RemoteSiteModel.LibraryFolder folder, ref bool hasItems, ref bool hasSubFolders)
         {
             try
             {
@@ -204,27 +204,27 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 listItem, ListExporter.i status)
+        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 listItem, ListExporter.i status)
         {
             bool success = true;
             bool folderProcessed = false;
             string errorMessage = string.Empty;
             bool folderCreated = false, exportItemFolder = false;
             Guid itemId = listItem != null ? listItem.__n75d6f53eed260574c386292f() : Guid.Empty;
-            __n9571a7e38acef1757c493517.LibraryFolder folder = null;
+            RemoteSiteModel.LibraryFolder folder = null;
             DateTime createdDate = DateTime.Now;
             DateTime modifiedDate = DateTime.Now;
             string folderName;
             string targetPath = destinationPath;
             string sourceUrl = folderUrl;
             string folderTitle = folderUrl;
-            __n9571a7e38acef1757c493517.SiteList sourceList = null;
+            RemoteSiteModel.SiteList sourceList = null;
             bool isList = false;
             bool hasSubFolders = true;
             bool hasItems = true;
             Task<string> permissionTask;
             bool exportListDirectly;
-            __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 listSettings;
+            RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 listSettings;
             string listFileName, itemFolderName;
             ListExporter.j itemRequest;
             ListExporter.n alternateItemRequest;
@@ -239,18 +239,18 @@ namespace Pelvera.SPListX.Exporting
             {
                 try
                 {
-                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(source.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(source.GetType()))
                     {
-                        folder = (__n9571a7e38acef1757c493517.LibraryFolder)source;
+                        folder = (RemoteSiteModel.LibraryFolder)source;
                         createdDate = folder.__n0fc594b1c5bd7c30c6eac959();
                         modifiedDate = folder.__nd0fc033fe0615cbd05cb88c8();
                         exportItemFolder = false;
                         createSubFolder = createSubFolder && (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                         GetChildCounts(folder, ref hasItems, ref hasSubFolders);
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(source.GetType()))
+                    else if (typeof(RemoteSiteModel.SiteList).Equals(source.GetType()))
                     {
-                        sourceList = (__n9571a7e38acef1757c493517.SiteList)source;
+                        sourceList = (RemoteSiteModel.SiteList)source;
                         folder = sourceList.GetRootFolder();
                         createdDate = DateTime.Now;
                         modifiedDate = DateTime.Now;

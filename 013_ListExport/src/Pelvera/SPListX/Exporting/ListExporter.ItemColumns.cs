@@ -1,6 +1,6 @@
 using LogAccess;
 using __na963f81adc3205f5338c655e;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using __n8831e52a606fea458d2c00e5;
 using Microsoft.SharePoint.Client;
 using System;

@@ -11,7 +11,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Method to write the XML file in XML mode
         /// </summary>
-        private void WriteItemXml(__n9571a7e38acef1757c493517.SiteList provider, System.Collections.Hashtable htItemValues, string itemURL, string sFileName, Guid lItemId, System.Collections.Generic.Dictionary<string, string> customValues)
+        private void WriteItemXml(RemoteSiteModel.SiteList provider, System.Collections.Hashtable htItemValues, string itemURL, string sFileName, Guid lItemId, System.Collections.Generic.Dictionary<string, string> customValues)
         {
             // The writer is created lazily on first use for this item.
             if (MetadataFileWriter == null)
@@ -1035,7 +1035,7 @@ namespace Pelvera.SPListX.Exporting
         private bool ExportItemMetadata(string sItemUrl, string sListUrl, bool bFolder, double lfileSize, object gItemId, string gContentId)
         {
             bool blnReturn = false;
-            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62> SPDFolderListofListCol = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62>();
+            System.Collections.Generic.List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62> SPDFolderListofListCol = new System.Collections.Generic.List<RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62>();
             try
             {
 
@@ -1063,7 +1063,7 @@ namespace Pelvera.SPListX.Exporting
                 if (SPDFolderListofListCol.Count > 0)
                 {
                     int viewNumber = 0;
-                    foreach (__n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 columns in SPDFolderListofListCol)
+                    foreach (RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 columns in SPDFolderListofListCol)
                     {
                         // Before each view, XewKZ is reset and the writer is closed and cleared,
                         // so mBsTm opens a fresh writer for that view.

@@ -393,7 +393,7 @@ namespace Pelvera.SPListX.Exporting
         /// Adds the column information to the dataset
         /// </summary>
         /// <param name="listViewFormatted">The list view formatted.</param>
-        private void AddListColumnInformation(__n9571a7e38acef1757c493517.SiteList listViewFormatted)
+        private void AddListColumnInformation(RemoteSiteModel.SiteList listViewFormatted)
         {
             // A list is fully described only the first time it is seen. Later calls only refresh
             // the parent row's values.
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                     libraryTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
                     if (!hw.Metadata.ExportMetadataColumns.Equals(ExportMetadataColumnsOptions.DontExport))
                     {
-                        __n9571a7e38acef1757c493517.RemoteListField format = null;
+                        RemoteSiteModel.RemoteListField format = null;
                         if (hw.Metadata.ExportMetadataColumns == ExportMetadataColumnsOptions.ExportSelected)
                         {
                             foreach (string columnName in ColumnSet.bqz.Keys)
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Every known metadata format is recorded with a true flag when all
                             // columns are exported.
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField metadataFormat in ColumnSet.bqy)
+                            foreach (RemoteSiteModel.RemoteListField metadataFormat in ColumnSet.bqy)
                             {
                                 logColumnTable.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.GetFieldTypeName(), true);
                             }
@@ -436,7 +436,7 @@ namespace Pelvera.SPListX.Exporting
                     }
 
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField documentLibraryColumnInformation in listViewFormatted.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField documentLibraryColumnInformation in listViewFormatted.GetListFields())
                     {
                         kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.GetDisplayName(), documentLibraryColumnInformation.GetFieldTypeName());
                     }
@@ -449,7 +449,7 @@ namespace Pelvera.SPListX.Exporting
                             bool found = false;
                             // The scan continues after a match, and found stays true once set.
                             // Only condition fields with no matching column in currentList go to kk.
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField data in currentList.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField data in currentList.GetListFields())
                             {
                                 if (string.Equals(data.GetDisplayName(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {

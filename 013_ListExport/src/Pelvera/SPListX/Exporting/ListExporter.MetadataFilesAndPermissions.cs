@@ -83,7 +83,7 @@ namespace Pelvera.SPListX.Exporting
         /// rebuilt on every path as a map from each column key to its wrapper. The first column
         /// with a given key wins, and later duplicates are skipped.
         /// </summary>
-        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.SiteList list, System.Guid viewId, string path)
+        private void WriteListMetadataFile(RemoteSiteModel.SiteList list, System.Guid viewId, string path)
         {
             string metadataFilePath = "";
             List<MetadataColumn> metadataColumns = new List<MetadataColumn>();
@@ -94,15 +94,15 @@ namespace Pelvera.SPListX.Exporting
             if (!viewId.Equals(System.Guid.Empty))
             {
                 {
-                    __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view;
+                    RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view;
                     if (list.woNtw().ALLRTZ(viewId))
                     {
                         {
                             view = list.woNtw().__ne4c57ab5376b93f4b1464415(viewId);
                             viewName = view.BYp5WZ();
-                            var viewColumns = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+                            var viewColumns = new List<RemoteSiteModel.RemoteListField>();
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in view.GetViewFields())
+                            foreach (RemoteSiteModel.RemoteListField column in view.GetViewFields())
                             {
                                 {
                                     viewColumns.Add(column);
@@ -129,7 +129,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.Metadata.MetadataFileNameMaskSelection = MetadataOptions.MetadataFileNameConventions.UseFileNameMask;
                             viewName = string.Empty;
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.bqy)
+                            foreach (RemoteSiteModel.RemoteListField column in ColumnSet.bqy)
                             {
                                 {
                                     if (!hy.Contains(column.GetInternalName()))
@@ -152,7 +152,7 @@ namespace Pelvera.SPListX.Exporting
                     // created below.
                     CwoPMZ(currentList, ref ColumnSet, false);
                     hy = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField column in ColumnSet.bqy)
+                    foreach (RemoteSiteModel.RemoteListField column in ColumnSet.bqy)
                     {
                         {
                             if (!hy.Contains(column.GetInternalName()))
@@ -491,7 +491,7 @@ namespace Pelvera.SPListX.Exporting
         /// Overload used for per-file or per-list metadata. Unlike the view overload, this one can
         /// resume a file that is already known, using the stored name, writer mode and row counter.
         /// </summary>
-        private void WriteListMetadataFile(__n9571a7e38acef1757c493517.SiteList list, string fileName)
+        private void WriteListMetadataFile(RemoteSiteModel.SiteList list, string fileName)
         {
             var metadataFilePath = "";
             if (hw.Metadata.CreateMetadataFile)
@@ -772,7 +772,7 @@ namespace Pelvera.SPListX.Exporting
         /// E9JvAZ columns are cleared after each row so their values do not carry over into the
         /// next data row. Errors are logged and never rethrown.
         /// </summary>
-        private void op(__n9571a7e38acef1757c493517.SiteList list)
+        private void op(RemoteSiteModel.SiteList list)
         {
             try
             {
@@ -926,7 +926,7 @@ namespace Pelvera.SPListX.Exporting
         /// column set. reset also runs re first. columnSet is passed by ref so that the caller's
         /// field is replaced.
         /// </summary>
-        private void CwoPMZ(__n9571a7e38acef1757c493517.SiteList list, ref eVnf1Z columnSet, bool reset)
+        private void CwoPMZ(RemoteSiteModel.SiteList list, ref eVnf1Z columnSet, bool reset)
         {
             if (reset)
             {
@@ -986,7 +986,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         {
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in columnSet.bqy)
+                            foreach (RemoteSiteModel.RemoteListField column in columnSet.bqy)
                             {
                                 {
                                     if (!hy.ContainsKey(column.GetInternalName()))

@@ -189,8 +189,8 @@ namespace Pelvera.SPListX.Exporting
             /// <param name="parentENodePath"> The parentENode path.</param>
             public void Prepare(
                 ListExporter runnerCore,
-                __n9571a7e38acef1757c493517.SiteList sourceList,
-                __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view,
+                RemoteSiteModel.SiteList sourceList,
+                RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 view,
                 string destinationUrl, string parentENodePath
             )
             {
@@ -221,8 +221,8 @@ namespace Pelvera.SPListX.Exporting
             /// <param name="query"> The query.</param>
             ///
             /// <returns> The query.</returns>
-            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(
-                ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query
+            public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(
+                ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query
             )
             {
                 // This branch depends on the integer value of the version-like property of the
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
                               itemResult.Vr9RTZ()
                           );
 
-                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b xmlNode = null;
+                    RemoteSiteModel.__n5b65c8d2f999be42dfda165b xmlNode = null;
 
                     try
                     {
@@ -954,7 +954,7 @@ namespace Pelvera.SPListX.Exporting
 
         private sealed partial class bf
         {
-            public bool ZkyctZ(__n9571a7e38acef1757c493517.RemoteListField c)
+            public bool ZkyctZ(RemoteSiteModel.RemoteListField c)
             {
                 // The name is compared ignoring case.
                 return c.GetDisplayName()

@@ -90,7 +90,7 @@ namespace Pelvera.SPListX.Exporting
         /// name and converted by column type. A failure is logged and stops filling the remaining
         /// fields.
         /// </summary>
-        private void ns(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        private void ns(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -107,7 +107,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField column in currentList.GetListFields())
                             {
                                 // A field is matched to a column by display name, ignoring case.
                                 // Columns whose internal name is bg.г() are skipped.
@@ -241,7 +241,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the folder and takes lookup values
         /// from the folder's XML element.
         /// </summary>
-        private void ns(__n9571a7e38acef1757c493517.LibraryFolder folder)
+        private void ns(RemoteSiteModel.LibraryFolder folder)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -258,7 +258,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField column in currentList.GetListFields())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
@@ -368,7 +368,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the file and takes lookup values
         /// from the file's XML element.
         /// </summary>
-        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file)
+        private void FillRuleRow(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -386,7 +386,7 @@ namespace Pelvera.SPListX.Exporting
 
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.RemoteListField column in currentList.GetListFields())
+                            foreach (RemoteSiteModel.RemoteListField column in currentList.GetListFields())
                             {
                                 if (string.Equals(field.DisplayName, column.GetDisplayName(), StringComparison.InvariantCultureIgnoreCase) && column.GetInternalName() != bg.г())
                                 {
@@ -566,7 +566,7 @@ namespace Pelvera.SPListX.Exporting
         /// set, the item is exported. When hl is non-empty, no rule is evaluated and the item is
         /// not exported.
         /// </summary>
-        public bool nu(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, string targetPath, string fileName, double fileSize)
+        public bool nu(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item, string targetPath, string fileName, double fileSize)
         {
             bool export = false;
             MtVniZ(item);
@@ -630,7 +630,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// Decides whether a file is exported. forceExport skips every rule check.
         /// </summary>
-        public bool s5Kdi(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string targetPath, string fileName, double fileSize, bool forceExport)
+        public bool s5Kdi(RemoteSiteModel.__n5b65c8d2f999be42dfda165b file, string targetPath, string fileName, double fileSize, bool forceExport)
         {
             bool export = false;
             ZOFov(file);
@@ -690,7 +690,7 @@ namespace Pelvera.SPListX.Exporting
         /// alternate. Lists have no created or modified times, so the current time and a size of 1
         /// are used.
         /// </summary>
-        public bool nv(__n9571a7e38acef1757c493517.SiteList list)
+        public bool nv(RemoteSiteModel.SiteList list)
         {
             bool export = false;
             ny(list);
@@ -736,7 +736,7 @@ namespace Pelvera.SPListX.Exporting
         /// Decides whether a folder is exported and, for folders whose content type id starts with
         /// bg.apd(), may prepare the package folder and write its metadata file.
         /// </summary>
-        public bool nw(__n9571a7e38acef1757c493517.LibraryFolder folder, string targetFolder, double size, System.Guid listId)
+        public bool nw(RemoteSiteModel.LibraryFolder folder, string targetFolder, double size, System.Guid listId)
         {
             bool export = false;
             oa(folder);
@@ -991,7 +991,7 @@ namespace Pelvera.SPListX.Exporting
         /// Fills the list-level fields used by nr. The item and version fields are cleared because
         /// a list has none.
         /// </summary>
-        private void ny(__n9571a7e38acef1757c493517.SiteList list)
+        private void ny(RemoteSiteModel.SiteList list)
         {
             listTemplateId = string.Empty;
             listBaseType = string.Empty;
@@ -1018,7 +1018,7 @@ namespace Pelvera.SPListX.Exporting
         /// Reads the item's properties into the fields used by nr. The date fields default to now,
         /// and they are only set from the item when item.__ncaf97de34d89f8a7e0b0c006() is true.
         /// </summary>
-        private void MtVniZ(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        private void MtVniZ(RemoteSiteModel.__n39ffb7a14bf91d51421f087a item)
         {
             y0wycZ = string.Empty;
             WHr13Z = System.DateTime.Now;

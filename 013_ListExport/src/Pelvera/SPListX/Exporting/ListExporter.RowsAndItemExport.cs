@@ -6,11 +6,11 @@ using System.IO;
 using System.Threading.Tasks;
 using Model = Pelvera.SPListX.Exporting.Model;
 using Log = LogAccess.ErrorLogAccess;
-using ExportList = __n9571a7e38acef1757c493517.SiteList;
-using ExportItem = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
-using ItemVersion = __n9571a7e38acef1757c493517.__n756cad307ad31af100b55407;
-using VersionCollection = __n9571a7e38acef1757c493517.M6cBz;
-using ListField = __n9571a7e38acef1757c493517.RemoteListField;
+using ExportList = RemoteSiteModel.SiteList;
+using ExportItem = RemoteSiteModel.__n39ffb7a14bf91d51421f087a;
+using ItemVersion = RemoteSiteModel.__n756cad307ad31af100b55407;
+using VersionCollection = RemoteSiteModel.M6cBz;
+using ListField = RemoteSiteModel.RemoteListField;
 using ExportSession = __na963f81adc3205f5338c655e.__nb572e6d50f507556cf64d7e2;
 using PathValidator = __na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6;
 

@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in currentList.GetListFields())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -285,7 +285,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField field in currentList.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField field in currentList.GetListFields())
                         {
 
                             if (string.Equals(field.GetDisplayName(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -569,7 +569,7 @@ namespace Pelvera.SPListX.Exporting
         /// previous export. qFzLeZ and RuleConditionTable are cleared first so no earlier result is mixed with
         /// the new one. qyHdm is set when any placeholder was present.
         /// </summary>
-        private void pXiaR(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a source)
+        private void pXiaR(RemoteSiteModel.__n39ffb7a14bf91d51421f087a source)
         {            
             LEjUr = string.Empty;
             
@@ -704,7 +704,7 @@ namespace Pelvera.SPListX.Exporting
         /// Works like the overload above for this source type, but uses the bg.bfm(), bg.bfs() and
         /// bg.bfn()/bg.bfr() variants. Here LEjUr stays empty when no single row matches.
         /// </summary>
-        private void pXiaR(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b source)
+        private void pXiaR(RemoteSiteModel.__n5b65c8d2f999be42dfda165b source)
         {
             LEjUr = string.Empty;
             try
@@ -820,7 +820,7 @@ namespace Pelvera.SPListX.Exporting
         /// Fills the placeholders in hf, which nn builds, and writes the result into hk. It does
         /// not touch LEjUr and adds no extra column-3 value.
         /// </summary>
-        private void pXiaR(__n9571a7e38acef1757c493517.LibraryFolder source)
+        private void pXiaR(RemoteSiteModel.LibraryFolder source)
         {
             
             try

@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
         /// ImportTopLevelOnly is set, or when the folder-structure flag blocks a non-view export.
         /// It returns true otherwise, including when the outer catch has swallowed an exception.
         /// </summary>
-        private bool mBsTm(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
+        private bool mBsTm(string folderUrl, string exportDirectory, bool createItemFolder, double folderLevel, object obj, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 listItemHasFolderStructureInformationFlag, l createFolderStructureAction)
         {
             bool status = true;
             bool isFileExceptionOccurred = false;
@@ -25,14 +25,14 @@ namespace Pelvera.SPListX.Exporting
             // id is Guid.Empty when no flag object is passed. The view-export subfolder branch
             // further down requires a non-empty id.
             Guid id = listItemHasFolderStructureInformationFlag != null ? listItemHasFolderStructureInformationFlag.__n75d6f53eed260574c386292f() : Guid.Empty;
-            __n9571a7e38acef1757c493517.LibraryFolder listItem = null;
+            RemoteSiteModel.LibraryFolder listItem = null;
             DateTime createdDate, modifiedDate;
             createdDate = DateTime.Now;
             modifiedDate = DateTime.Now;
             string saveDirectory = exportDirectory;
             string listRootFolderPath = folderUrl;
             string tempList = folderUrl;
-            __n9571a7e38acef1757c493517.SiteList previousVersionInfo = null;
+            RemoteSiteModel.SiteList previousVersionInfo = null;
             bool isViewItemsExport = false;
             bool checkFolderPermissions = true;
             bool itemsHavePermissions = true;
@@ -55,9 +55,9 @@ namespace Pelvera.SPListX.Exporting
                     // falls through both branches. If obj matches neither, listItem stays null and
                     // the first dereference after this block throws. The outer catch logs that and
                     // the method still returns true.
-                    if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(obj.GetType()))
+                    if (typeof(RemoteSiteModel.LibraryFolder).Equals(obj.GetType()))
                     {
-                        listItem = (__n9571a7e38acef1757c493517.LibraryFolder)obj;
+                        listItem = (RemoteSiteModel.LibraryFolder)obj;
                         createdDate = listItem.__n0fc594b1c5bd7c30c6eac959();
                         modifiedDate = listItem.__nd0fc033fe0615cbd05cb88c8();
                         isViewItemsExport = false;
@@ -66,9 +66,9 @@ namespace Pelvera.SPListX.Exporting
                         createItemFolder = createItemFolder && (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems);
                         ly(listItem, ref checkFolderPermissions, ref itemsHavePermissions);
                     }
-                    else if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(obj.GetType()))
+                    else if (typeof(RemoteSiteModel.SiteList).Equals(obj.GetType()))
                     {
-                        previousVersionInfo = (__n9571a7e38acef1757c493517.SiteList)obj;
+                        previousVersionInfo = (RemoteSiteModel.SiteList)obj;
                         listItem = previousVersionInfo.GetRootFolder();
                         // Versions carry no dates of their own here, so any retained created or
                         // modified date becomes the current time.
@@ -167,7 +167,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 fileCreationReponse = true;
                                 dp = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(listItem.__na9ab47c819acd40444456dc7());
+                                RemoteSiteModel.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(listItem.__na9ab47c819acd40444456dc7());
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
@@ -272,11 +272,11 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (isFileExceptionOccurred)
                                             {
-                                                if (typeof(__n9571a7e38acef1757c493517.SiteList).Equals(obj.GetType()))
+                                                if (typeof(RemoteSiteModel.SiteList).Equals(obj.GetType()))
                                                 {
                                                     dt = be.atx();
                                                 }
-                                                else if (typeof(__n9571a7e38acef1757c493517.LibraryFolder).Equals(obj.GetType()))
+                                                else if (typeof(RemoteSiteModel.LibraryFolder).Equals(obj.GetType()))
                                                 {
                                                     if (packageFolderCreated)
                                                     {
@@ -988,7 +988,7 @@ namespace Pelvera.SPListX.Exporting
                     // Each rule's placeholder yt is replaced by the matching field's GetInternalName()
                     // value when a field matches. Otherwise it is replaced by the eventValue
                     // parsed from the rule.
-                    IEnumerable<__n9571a7e38acef1757c493517.RemoteListField> field = listColumns.Cast<__n9571a7e38acef1757c493517.RemoteListField>().Where(ruleFilter.ZJmZmZ);
+                    IEnumerable<RemoteSiteModel.RemoteListField> field = listColumns.Cast<RemoteSiteModel.RemoteListField>().Where(ruleFilter.ZJmZmZ);
                     if (field.Count() > 0)
                     {
                         clImz = clImz.Replace(ruleFilter.yt, field.FirstOrDefault().GetInternalName());

@@ -877,7 +877,7 @@ namespace Pelvera.SPListX.Exporting
                                                 ppyWz = null;
                                             }
 
-                                            ppyWz = (__n9571a7e38acef1757c493517.ConnectedSiteInfo)remoteObject;
+                                            ppyWz = (RemoteSiteModel.ConnectedSiteInfo)remoteObject;
                                         }
                                         else
                                         {
@@ -887,24 +887,24 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (remoteObjectType == RemoteObjectType.RecycleBin)
                                             {
-                                                currentList = (__n9571a7e38acef1757c493517.SiteList)remoteObject;
+                                                currentList = (RemoteSiteModel.SiteList)remoteObject;
                                                 ppyWz = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
-                                                __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
+                                                RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
                                                 currentList = folder.GetList();
                                                 ppyWz = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
-                                                __n9571a7e38acef1757c493517.LibraryFolder file = (__n9571a7e38acef1757c493517.LibraryFolder)remoteObject;
+                                                RemoteSiteModel.LibraryFolder file = (RemoteSiteModel.LibraryFolder)remoteObject;
                                                 currentList = file.GetList();
                                                 ppyWz = currentList.GetWeb();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
-                                                __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                                                RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
                                                 currentList = documentSetVersion.GetList();
                                                 ppyWz = currentList.GetWeb();
                                             }
@@ -967,7 +967,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 else if (ppyWz != null)
                                 {
-                                    __n9571a7e38acef1757c493517.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = ppyWz.B6Xkh();
+                                    RemoteSiteModel.__na19a8af2e4d59f1f55aa12f5 documentSetProperties = ppyWz.B6Xkh();
 
                                     if (documentSetProperties != null && !Guid.Equals(documentSetProperties.gXBce(), Guid.Empty))
                                     {
@@ -1060,7 +1060,7 @@ namespace Pelvera.SPListX.Exporting
 
                     if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                     {
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remotelist;
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b documentSetVersion = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), documentSetVersion.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), documentSetVersion.GetWeb().BYp5WZ());
@@ -1074,7 +1074,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else if (remoteObjectType == RemoteObjectType.Folder)
                     {
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remotelist;
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remotelist;
 
                         eventTitle = eventTitle.Replace(b.ar.adv(), folder.GetList().BYp5WZ());
                         eventTitle = eventTitle.Replace(b.ar.aeb(), folder.GetWeb().BYp5WZ());

@@ -158,7 +158,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // A field with a matching display name has its name replaced in the query
                         // by the internal name from GetInternalName. Otherwise the rule's own text is used.
-                        var matches = from field in listColumns.Cast<__n9571a7e38acef1757c493517.RemoteListField>() where field.EvJwZ() == fieldName select field;
+                        var matches = from field in listColumns.Cast<RemoteSiteModel.RemoteListField>() where field.EvJwZ() == fieldName select field;
                         if (matches.Count() > 0)
                         {
                             clImz = clImz.Replace(fieldName, matches.FirstOrDefault().GetInternalName());
@@ -297,8 +297,8 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The range includes both ends. The bounds are parsed from the start and end range
                 // values of the settings.
-                return ((vn >= __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionStartRange.ToString())
-                    && vn <= __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionEndRange.ToString())));
+                return ((vn >= RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionStartRange.ToString())
+                    && vn <= RemoteSiteModel.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionEndRange.ToString())));
             }
             else if (bProceed && hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions)
             {
@@ -359,7 +359,7 @@ namespace Pelvera.SPListX.Exporting
         /// and duplicate texts are skipped without using up a number. An index that is not found
         /// returns null, not an empty string.
         /// </summary>
-        private string qm(__n9571a7e38acef1757c493517.RemoteListField web, string expXml)
+        private string qm(RemoteSiteModel.RemoteListField web, string expXml)
         {
             Dictionary<string, string> dicLookup = new Dictionary<string, string>();
             string strLookup = string.Empty;

@@ -29,13 +29,13 @@ namespace Pelvera.SPListX.Exporting
         /// cancellation or the evaluation limit, and None otherwise. An exception on one site is
         /// logged and the loop continues with the next site.
         /// </summary>
-        private ListExporter.ProcessState ProcessSites(__n9571a7e38acef1757c493517.ConnectedSiteInfo sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
+        private ListExporter.ProcessState ProcessSites(RemoteSiteModel.ConnectedSiteInfo sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
         {
             string sitePath = string.Empty;
             try
             {
                 rl();
-                __n9571a7e38acef1757c493517.WebListCollection webs;
+                RemoteSiteModel.WebListCollection webs;
                 webs = null;
                 if (hw.ListRuleSettings.ApplyExportCondition == true)
                 {
@@ -52,7 +52,7 @@ namespace Pelvera.SPListX.Exporting
                 if (webs.Count > 0)
                 {
                     ia = exportPath;
-                    foreach (__n9571a7e38acef1757c493517.SiteList listInfo in webs)
+                    foreach (RemoteSiteModel.SiteList listInfo in webs)
                     {
                         try
                         {
@@ -164,7 +164,7 @@ namespace Pelvera.SPListX.Exporting
                         // Establish Web for Processing
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.SiteList web = (__n9571a7e38acef1757c493517.SiteList)remoteObject;
+                        RemoteSiteModel.SiteList web = (RemoteSiteModel.SiteList)remoteObject;
                         ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         kv = bg.ψ();
                         lg = true;
@@ -202,7 +202,7 @@ namespace Pelvera.SPListX.Exporting
                         // Establish Library for Processing
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.LibraryFolder list = (__n9571a7e38acef1757c493517.LibraryFolder)remoteObject;
+                        RemoteSiteModel.LibraryFolder list = (RemoteSiteModel.LibraryFolder)remoteObject;
                         ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         kv = bg.ban();
                         lg = true;
@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         // Processing Folder
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
                         ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
                         lg = true;
                         lo = true;
@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPListItem)
                     {
                         // Establish Item for Processing
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
                         ObjectUrl = item.__na125081a0ea7a5c88b26f709();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
@@ -441,7 +441,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.SiteList web = (__n9571a7e38acef1757c493517.SiteList)remoteObject;
+                        RemoteSiteModel.SiteList web = (RemoteSiteModel.SiteList)remoteObject;
                         ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         if (nv(currentList))
                         {
@@ -469,7 +469,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         bqo = 1;
                         bqp = 0;
-                        __n9571a7e38acef1757c493517.LibraryFolder list = (__n9571a7e38acef1757c493517.LibraryFolder)remoteObject;
+                        RemoteSiteModel.LibraryFolder list = (RemoteSiteModel.LibraryFolder)remoteObject;
                         ObjectUrl = list.__na125081a0ea7a5c88b26f709();
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
@@ -497,7 +497,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == RemoteObjectType.SPFolder)
                     {
                         lk = bg.afv();
-                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        RemoteSiteModel.__n39ffb7a14bf91d51421f087a folder = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)remoteObject;
                         ObjectUrl = folder.__na125081a0ea7a5c88b26f709();
                         lo = true;
                         string folderName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);
@@ -547,7 +547,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         lk = bg.afv();
                         // Establish Item for Processing
-                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        RemoteSiteModel.__n5b65c8d2f999be42dfda165b item = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)remoteObject;
                         ObjectUrl = item.__na125081a0ea7a5c88b26f709();
                         lo = true;
                         string itemName = ObjectUrl.Substring(ObjectUrl.LastIndexOf(bg.җ()) + 1);

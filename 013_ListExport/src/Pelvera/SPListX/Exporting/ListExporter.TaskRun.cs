@@ -19,7 +19,7 @@ using System.Reflection;
 using System.Threading.Tasks;
 using System.Collections.Concurrent;
 using __na963f81adc3205f5338c655e;
-using __n9571a7e38acef1757c493517;
+using RemoteSiteModel;
 using ko;
 using ks;
 using __na125081a0ea7a5c88b26f709;
@@ -106,7 +106,7 @@ namespace Pelvera.SPListX.Exporting
                         azr = 1;
                         azs = 0;
 
-                        var eListManager = (__n9571a7e38acef1757c493517.SiteList)requestObject;
+                        var eListManager = (RemoteSiteModel.SiteList)requestObject;
                         ObjectUrl = eListManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))
@@ -146,7 +146,7 @@ namespace Pelvera.SPListX.Exporting
                         azr = 1;
                         azs = 0;
 
-                        var eListViewManager = (__n9571a7e38acef1757c493517.LibraryFolder)requestObject;
+                        var eListViewManager = (RemoteSiteModel.LibraryFolder)requestObject;
                         ObjectUrl = eListViewManager.__na125081a0ea7a5c88b26f709();
 
                         if (lo(currentList))
@@ -176,7 +176,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)4)
                     {
                         ep = b.ar.ahl();
-                        var folderListItem = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)requestObject;
+                        var folderListItem = (RemoteSiteModel.__n39ffb7a14bf91d51421f087a)requestObject;
                         ObjectUrl = folderListItem.__na125081a0ea7a5c88b26f709();
 
                         et = true;
@@ -228,7 +228,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (objectType == (RemoteObjectType)5)
                     {
                         ep = b.ar.ahl();
-                        var fileListItem = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)requestObject;
+                        var fileListItem = (RemoteSiteModel.__n5b65c8d2f999be42dfda165b)requestObject;
                         ObjectUrl = fileListItem.__na125081a0ea7a5c88b26f709();
 
                         et = true;
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
         /// When metadata output is enabled, it then opens the metadata writer MetadataFileWriter and records
         /// the file in en and metadataFileNames.
         /// </summary>
-        private void LogMetadata(__n9571a7e38acef1757c493517.SiteList eListManager, System.Guid ViewId)
+        private void LogMetadata(RemoteSiteModel.SiteList eListManager, System.Guid ViewId)
         {
             ai viewScope = new ai();
             viewScope.parentExporter = this;
@@ -677,14 +677,14 @@ namespace Pelvera.SPListX.Exporting
             ListViewInformation listViewInformation = new ListViewInformation();
             if (!ViewId.Equals(System.Guid.Empty))
             {
-                __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 eView = null;
+                RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 eView = null;
                 if (eListManager.woNtw().ALLRTZ(ViewId))
                 {
                     eView = eListManager.woNtw().__ne4c57ab5376b93f4b1464415(ViewId);
                     viewScope.Bmtde = eView.BYp5WZ();
-                    List<__n9571a7e38acef1757c493517.RemoteListField> viewFields = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+                    List<RemoteSiteModel.RemoteListField> viewFields = new List<RemoteSiteModel.RemoteListField>();
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in eView.GetViewFields())
+                    foreach (RemoteSiteModel.RemoteListField field in eView.GetViewFields())
                     {
                         viewFields.Add(field);
                         // A field key that appears more than once keeps its first entry in gb.
@@ -705,7 +705,7 @@ namespace Pelvera.SPListX.Exporting
                     viewScope.Bmtde = string.Empty;
 
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField field in ColumnSet.azk)
+                    foreach (RemoteSiteModel.RemoteListField field in ColumnSet.azk)
                     {
                         if (!gb.Contains(field.GetInternalName()))
                         {
@@ -720,7 +720,7 @@ namespace Pelvera.SPListX.Exporting
                 CwoPMZ(currentList, ref ColumnSet, false);
 
                 gb = new Hashtable();
-                foreach (__n9571a7e38acef1757c493517.RemoteListField field in ColumnSet.azk)
+                foreach (RemoteSiteModel.RemoteListField field in ColumnSet.azk)
                 {
                     if (!gb.Contains(field.GetInternalName()))
                     {

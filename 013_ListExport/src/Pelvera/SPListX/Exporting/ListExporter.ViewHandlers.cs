@@ -7,7 +7,7 @@ namespace Pelvera.SPListX.Exporting
 	using Pelvera.SPListX;
 	using Pelvera.SPListX.Exporting;
 	using LogAccess;
-	using __n9571a7e38acef1757c493517;
+	using RemoteSiteModel;
 	using __n8831e52a606fea458d2c00e5;
 	using Pelvera.SPListX.Exporting.ProcessManagement;
 	using System.Data;

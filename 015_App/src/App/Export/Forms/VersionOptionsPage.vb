@@ -213,8 +213,8 @@ Partial Public Class VersionOptionsPage
         ' The range boxes are enabled only while VersionRangeOption is checked (see
         ' initializeControls), so this block runs only in version-range mode.
         If VersionStartTextBox.Enabled = True And VersionEndTextBox.Enabled = True Then
-            minimumVersion = __n9571a7e38acef1757c493517.VersionParser.FromFullVersion(VersionStartTextBox.Text.Trim())
-            maximumVersion = __n9571a7e38acef1757c493517.VersionParser.FromFullVersion(VersionEndTextBox.Text.Trim())
+            minimumVersion = RemoteSiteModel.VersionParser.FromFullVersion(VersionStartTextBox.Text.Trim())
+            maximumVersion = RemoteSiteModel.VersionParser.FromFullVersion(VersionEndTextBox.Text.Trim())
             ' A parse result equal to Version 0.0 counts as unusable input. The start box is
             ' checked first, so only one message is shown per call.
             If minimumVersion = old Then

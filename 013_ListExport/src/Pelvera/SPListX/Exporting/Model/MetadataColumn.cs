@@ -22,7 +22,7 @@ namespace Pelvera.SPListX.Exporting.Model
         /// <summary>
         /// Copies name and type from a column definition; a null column throws.
         /// </summary>
-        public MetadataColumn(__n9571a7e38acef1757c493517.ColumnDefinition column)
+        public MetadataColumn(RemoteSiteModel.ColumnDefinition column)
         {
             this.Name = "";
             this.Type = "";

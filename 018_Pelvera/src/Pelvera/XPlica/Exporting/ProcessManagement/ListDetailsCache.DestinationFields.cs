@@ -9,8 +9,8 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using DocumentFormat.OpenXml.Vml.Office;
 using Microsoft.SharePoint.Client;
 using Pelvera.XPlica.Exporting.Model;
-using IContentTypeField = __n9571a7e38acef1757c493517.RemoteListField;
-using ISourceList = __n9571a7e38acef1757c493517.SiteList;
+using IContentTypeField = RemoteSiteModel.RemoteListField;
+using ISourceList = RemoteSiteModel.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -12,9 +12,9 @@ using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.WorkflowServices;
 using Pelvera.SharePoint.Remoting;
 using Version = Pelvera.SharePoint.Remoting.SPVersion;
-using List = __n9571a7e38acef1757c493517.SiteList;
+using List = RemoteSiteModel.SiteList;
 using View = Pelvera.XPlica.Exporting.ProcessManagement.ListDetailsCache.FilePathInformation;
-using Field = __n9571a7e38acef1757c493517.RemoteListField;
+using Field = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

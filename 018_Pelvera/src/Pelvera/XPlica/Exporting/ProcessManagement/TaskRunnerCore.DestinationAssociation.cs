@@ -36,7 +36,7 @@ using LicenseManager = Pelvera.XPlica.Exporting.LicenseManager;
 using ErrorLogger = Pelvera.Windows.Application.Logging.ErrorLog;
 using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
 using Web = Pelvera.SharePoint.Remoting.SPWeb;
-using List = __n9571a7e38acef1757c493517.SiteList;
+using List = RemoteSiteModel.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

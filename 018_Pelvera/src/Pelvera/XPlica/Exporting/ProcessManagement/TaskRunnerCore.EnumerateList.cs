@@ -12,7 +12,7 @@ using Pelvera.XPlica.Exporting.Properties;
 using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.XPlica.Exporting.SOM.XPlicaMetadata;
 using Web = Pelvera.SharePoint.Remoting.SPWeb;
-using List = __n9571a7e38acef1757c493517.SiteList;
+using List = RemoteSiteModel.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -21,8 +21,8 @@ using Pelvera.SharePoint.Remoting.SharePoint;
 using DocumentFormat.OpenXml.CustomProperties;
 
 using RemotingConstants = Pelvera.SharePoint.Remoting.RemotingConstants;
-using ExtendedList = __n9571a7e38acef1757c493517.SiteList;
-using ExtendedColumn = __n9571a7e38acef1757c493517.RemoteListField;
+using ExtendedList = RemoteSiteModel.SiteList;
+using ExtendedColumn = RemoteSiteModel.RemoteListField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -20,7 +20,7 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
 using Folder = Pelvera.SharePoint.Remoting.SPFolder;
 using Web = Pelvera.SharePoint.Remoting.SPWeb;
-using List = __n9571a7e38acef1757c493517.SiteList;
+using List = RemoteSiteModel.SiteList;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

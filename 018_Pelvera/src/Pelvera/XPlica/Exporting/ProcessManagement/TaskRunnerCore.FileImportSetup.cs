@@ -12,7 +12,7 @@ using Pelvera.XPlica.Exporting.Controls;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Field = Pelvera.SharePoint.Remoting.SPField;
-using List = __n9571a7e38acef1757c493517.SiteList;
+using List = RemoteSiteModel.SiteList;
 using Usage = Pelvera.Windows.Application.Usage;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

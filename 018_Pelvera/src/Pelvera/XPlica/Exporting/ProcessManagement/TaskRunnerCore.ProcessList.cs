@@ -26,7 +26,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     using Pelvera.XPlica.Exporting.Model;
     using Pelvera.XPlica.Exporting.SOM;
     using Web = Pelvera.SharePoint.Remoting.SPWeb;
-    using List = __n9571a7e38acef1757c493517.SiteList;
+    using List = RemoteSiteModel.SiteList;
     using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
     using WorkflowInstance = Pelvera.XPlica.Exporting.ProcessManagement.ItemWorkflow;
     using Workflow = Pelvera.XPlica.Exporting.ProcessManagement.ItemWorkflow;

@@ -172,7 +172,7 @@ Public Class CheckWebServiceExistenceDialog
                         End If
                     End Try
                 End If
-            Catch webEx As __n9571a7e38acef1757c493517.ProcessException
+            Catch webEx As RemoteSiteModel.ProcessException
                 _hasXPlicaServices = False
                 ' The inner message usually names the real cause, so it is preferred.
                 If webEx.InnerException IsNot Nothing Then

@@ -59,7 +59,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <param name="managedProperties">List of managed property columns to be fetched from EaList.</param>
         /// <param name="bucket">Name of the bucket</param>
         /// <param name="queryFilter">Search query filter configured for updating profile.</param>
-        public ListExecutionContext(__n9571a7e38acef1757c493517.SiteList eaListDestination, TaskSettings settings, List<DataColumn> columns, List<string> lookupColumns, List<string> managedProperties, string bucket, string queryFilter)
+        public ListExecutionContext(RemoteSiteModel.SiteList eaListDestination, TaskSettings settings, List<DataColumn> columns, List<string> lookupColumns, List<string> managedProperties, string bucket, string queryFilter)
         {
             // Both start empty so that BucketName and SearchQueryFilter read as empty, not null,
             // if an exception is thrown before the arguments are stored.
@@ -71,16 +71,16 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 taskSettings = settings;
                 bucketName = bucket;
                 searchQueryFilter = queryFilter;
-                qy = new Dictionary<string, __n9571a7e38acef1757c493517.RemoteListField>();
-                qz = new Dictionary<__n9571a7e38acef1757c493517.RemoteListField, System.Collections.Specialized.StringCollection>();
-                ra = new Dictionary<DataColumn, __n9571a7e38acef1757c493517.RemoteListField>();
+                qy = new Dictionary<string, RemoteSiteModel.RemoteListField>();
+                qz = new Dictionary<RemoteSiteModel.RemoteListField, System.Collections.Specialized.StringCollection>();
+                ra = new Dictionary<DataColumn, RemoteSiteModel.RemoteListField>();
                 dependentColumns = new List<DataColumn>();
                 independentColumns = new List<DataColumn>();
                 contentTypeSources = new Dictionary<string, ContentTypeSource>();
                 readOnlyColumns = new List<DataColumn>();
-                rf = new List<__n9571a7e38acef1757c493517.RemoteListField>();
-                kiedX = new List<__n9571a7e38acef1757c493517.RemoteListField> ();
-                rg = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+                rf = new List<RemoteSiteModel.RemoteListField>();
+                kiedX = new List<RemoteSiteModel.RemoteListField> ();
+                rg = new List<RemoteSiteModel.RemoteListField>();
                 // This runs before any data column is handled because it only reads the
                 // destination's fields. LookupFields is therefore complete even when column
                 // matching fails later.
@@ -156,7 +156,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // that does not change the result of IsSystemMetadata.
                 if (metadataSettings.FileCreatedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -166,7 +166,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileModifiedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -176,7 +176,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderCreatedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderCreatedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -186,7 +186,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderModifiedDateOptions == SystemDateUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderModifiedDate, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -196,7 +196,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderCreatedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -206,7 +206,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderModifiedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -216,7 +216,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileCreatedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileCreatedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -226,7 +226,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileModifiedByOptions == SystemUserUpdateOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileModifiedBy, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -238,7 +238,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // SelectedColumn, which matches the rule used in PopulateReadOnlyColumns.
                 if (metadataSettings.FileContentTypeOption == ContentTypeOptions.All)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -248,7 +248,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderContentTypeOption == ContentTypeOptions.All)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentType, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -258,7 +258,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileContentApprovalStatus == ContentApprovalStatusOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -268,7 +268,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FileApproverCommentsOption == ApproverCommentOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FileContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -278,7 +278,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderContentApprovalStatus == ContentApprovalStatusOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentApprovalStatusColumnName, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -288,7 +288,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 if (metadataSettings.FolderApproverCommentsOption == ApproverCommentOptions.SelectedColumn)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.FolderContentApprovalStatusComment, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -300,7 +300,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 // empty name never matches a field.
                 if (metadataSettings.ReferenceOption && !string.IsNullOrEmpty(metadataSettings.ReferenceColumn))
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                     {
                         if (string.Compare(eaListField.GetDisplayName(), metadataSettings.ReferenceColumn, true, System.Globalization.CultureInfo.InvariantCulture) == 0)
                         {
@@ -322,7 +322,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// </summary>
         /// <param name="field">Name of the EaListField object</param>
         /// <returns>True if EaListField is found within the option-based system metadata list or is null. False otherwise.</returns>
-        public bool IsSystemMetadata(__n9571a7e38acef1757c493517.RemoteListField field)
+        public bool IsSystemMetadata(RemoteSiteModel.RemoteListField field)
         {
             // A null field returns true, so callers treat it like system metadata and skip it
             // without needing their own null check.
@@ -364,7 +364,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                         // DataColumn instance appears twice in the list, Add throws. The outer
                         // catch logs this and skips the second copy.
                         ra.Add(col, null);
-                        foreach (__n9571a7e38acef1757c493517.RemoteListField eaListField in qw.GetListFields())
+                        foreach (RemoteSiteModel.RemoteListField eaListField in qw.GetListFields())
                         {
                             try
                             {
@@ -623,7 +623,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// Prepares map between field and valid values if the field is of type EaListFieldChoice
         /// </summary>
         /// <param name="field">EaListField object</param>
-        private void AddChoiceValues(__n9571a7e38acef1757c493517.RemoteListField field)
+        private void AddChoiceValues(RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -664,7 +664,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// Populate any lookup dependency for Task reporting and handeling.
         /// </summary>
         /// <param name="field">EaListField of the dependent column.</param>
-        private void AddLookupDependency(__n9571a7e38acef1757c493517.RemoteListField field)
+        private void AddLookupDependency(RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -686,10 +686,10 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// </summary>
         private void PopulateLookupFields()
         {
-            List<__n9571a7e38acef1757c493517.RemoteListField> list = new List<__n9571a7e38acef1757c493517.RemoteListField>();
+            List<RemoteSiteModel.RemoteListField> list = new List<RemoteSiteModel.RemoteListField>();
             try
             {
-                foreach (__n9571a7e38acef1757c493517.RemoteListField item in qw.GetListFields())
+                foreach (RemoteSiteModel.RemoteListField item in qw.GetListFields())
                 {
                     // First every field of the one type compared here is gathered. The nested loop
                     // below then checks each of them against every field in the destination.
@@ -698,9 +698,9 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                         list.Add(item);
                     }
                 }
-                foreach (__n9571a7e38acef1757c493517.RemoteListField item in list)
+                foreach (RemoteSiteModel.RemoteListField item in list)
                 {
-                    foreach (__n9571a7e38acef1757c493517.RemoteListField item2 in qw.GetListFields())
+                    foreach (RemoteSiteModel.RemoteListField item2 in qw.GetListFields())
                     {
                         // A gathered field is added once for every destination field whose value
                         // matches its own. It can appear in LookupFields several times, or not at
@@ -713,13 +713,13 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
                 }
                 // The two named fields are appended only when they exist. A list without them
                 // still builds without error.
-                __n9571a7e38acef1757c493517.RemoteListField fileLeafRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.σ());
+                RemoteSiteModel.RemoteListField fileLeafRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.σ());
                 if (fileLeafRef != null)
                 {
                     rg.Add(fileLeafRef);
                 }
 
-                __n9571a7e38acef1757c493517.RemoteListField fileRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.τ());
+                RemoteSiteModel.RemoteListField fileRef = qw.GetListFields().__ne4c57ab5376b93f4b1464415(a.y.τ());
                 if (fileRef != null)
                 {
                     rg.Add(fileRef);
@@ -741,7 +741,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the EaListRESTApis object.
         /// </summary>
-        public __n9571a7e38acef1757c493517.SiteList RestApis
+        public RemoteSiteModel.SiteList RestApis
         {
             get
             {
@@ -755,7 +755,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the EaListDestination object.
         /// </summary>
-        public __n9571a7e38acef1757c493517.SiteList Destination
+        public RemoteSiteModel.SiteList Destination
         {
             get
             {
@@ -766,7 +766,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the EaListField object which represents the subsite path.
         /// </summary>
-        public __n9571a7e38acef1757c493517.RemoteListField SubsitePathField
+        public RemoteSiteModel.RemoteListField SubsitePathField
         {
             get { return rh; }
         }
@@ -774,7 +774,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the EaListField object represents the FilePath.
         /// </summary>
-        public __n9571a7e38acef1757c493517.RemoteListField FilePathField
+        public RemoteSiteModel.RemoteListField FilePathField
         {
             get { return sdTYiZ; }
         }
@@ -782,7 +782,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the Map between data columns and EaListField object.
         /// </summary>
-        public Dictionary<DataColumn, __n9571a7e38acef1757c493517.RemoteListField> ColumnFieldMap
+        public Dictionary<DataColumn, RemoteSiteModel.RemoteListField> ColumnFieldMap
         {
             get { return ra; }
         }
@@ -822,7 +822,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the possible choice values of the list fields.
         /// </summary>
-        public Dictionary<__n9571a7e38acef1757c493517.RemoteListField, System.Collections.Specialized.StringCollection> ChoiceValues
+        public Dictionary<RemoteSiteModel.RemoteListField, System.Collections.Specialized.StringCollection> ChoiceValues
         {
             get { return qz; }
         }
@@ -830,7 +830,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Gets the fieldtype information for the Ealist fields.
         /// </summary>
-        public Dictionary<string, __n9571a7e38acef1757c493517.RemoteListField> FieldMap
+        public Dictionary<string, RemoteSiteModel.RemoteListField> FieldMap
         {
             get { return qy; }
         }
@@ -839,7 +839,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// This holds the fields collected by AddLookupDependency during column mapping. It becomes
         /// null after Dispose.
         /// </summary>
-        public List<__n9571a7e38acef1757c493517.RemoteListField> LookupDependencies
+        public List<RemoteSiteModel.RemoteListField> LookupDependencies
         {
             get { return rf; }
         }
@@ -859,7 +859,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// Adds a field to be cleaned up when this instance is disposed.
         /// </summary>
         /// <param name="field">Object of EAList Field</param>
-        internal void AddTemporaryField(__n9571a7e38acef1757c493517.RemoteListField field)
+        internal void AddTemporaryField(RemoteSiteModel.RemoteListField field)
         {
             try
             {
@@ -880,7 +880,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         /// <summary>
         /// Entries can repeat; see PopulateLookupFields. This list is not cleared by Dispose.
         /// </summary>
-        public List<__n9571a7e38acef1757c493517.RemoteListField> LookupFields
+        public List<RemoteSiteModel.RemoteListField> LookupFields
         {
             get { return rg; }
         }
