@@ -351,10 +351,10 @@ namespace DocumentImport
                                     // ErrorMessage then holds the URL, so the earlier call is
                                     // skipped for later items.
                                     if (string.IsNullOrEmpty(ErrorMessage)) {
-                                        xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                        xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     }
                                     targetSource.SaveMetadata();
-                                    xw.auy(targetSource.GetList(),targetSource.GetList().__n75d6f53eed260574c386292f(),targetSource.RelativeUrl,approveItem,"");
+                                    xw.auy(targetSource.GetList(),targetSource.GetList().GetObjectId(),targetSource.RelativeUrl,approveItem,"");
                                     ErrorMessage=targetSource.RelativeUrl;
                                     RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
                                     UpsertRecord(targetSource.__na125081a0ea7a5c88b26f709(),sourcePath, StartTime, ExportFolder);

@@ -305,7 +305,7 @@ namespace DocumentImport
                                 {
                                     keepPermissions = false;
                                 }
-                                ExclusionRules.auy(vy.GetList(), vy.GetList().__n75d6f53eed260574c386292f(), vy.RelativeUrl, keepPermissions, "");
+                                ExclusionRules.auy(vy.GetList(), vy.GetList().GetObjectId(), vy.RelativeUrl, keepPermissions, "");
                                 ErrorMessage = vy.RelativeUrl;
                             }
                         }
@@ -728,7 +728,7 @@ namespace DocumentImport
                                 {
                                     if (folderSource.GetList().rlHaW() || folderSource.GetList().__n1c5b1d8e326d96069b1abf1a())
                                     {
-                                        ExclusionRules.auy(folderSource.GetList(), folderSource.GetList().__n75d6f53eed260574c386292f(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
+                                        ExclusionRules.auy(folderSource.GetList(), folderSource.GetList().GetObjectId(), folderSource.RelativeUrl, !folderSource.GetList().__n1c5b1d8e326d96069b1abf1a(), "");
                                         ErrorMessage = folderSource.RelativeUrl;
                                     }
                                 }

@@ -169,7 +169,7 @@ namespace DocumentImport
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
 				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
-				this._listGuid = info.GetList().__n75d6f53eed260574c386292f();
+				this._listGuid = info.GetList().GetObjectId();
 				this.index = absoluteIndex;
 				// Records CompletedSize when the request is built, before OnCollect can reset it
 				// to 0 at the start of a block.
@@ -349,7 +349,7 @@ namespace DocumentImport
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
 				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
-				this._listGuid = info.GetList().__n75d6f53eed260574c386292f();
+				this._listGuid = info.GetList().GetObjectId();
 				this.subItemIndex = index;
 				this.blockStartIndex = this.task.CompletedSize;
 				

@@ -66,7 +66,7 @@ namespace RemoteSiteModel
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _file.TimeModified; }
         public string nQbPw() { return _file.Author; }
         public string __n8656618e6938e81df7f94dcc() { return _file.ModifiedBy; }
-        public int __n75d6f53eed260574c386292f() { return _file.ID; }
+        public int GetObjectId() { return _file.ID; }
         public string __n4c7869d08b6753c8fb8f4e0c() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
         public string GetId() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
         public System.Version __nb51a80b70327edd44be69cbd() { return _file.Version; }
@@ -100,7 +100,7 @@ namespace RemoteSiteModel
     public partial class ExportFileVersion
     {
         public string GetId() { return _version.ID.ToString(); }
-        public string __n75d6f53eed260574c386292f() { return _version.ID.ToString(); }
+        public string GetObjectId() { return _version.ID.ToString(); }
         public DocumentRecord zer9I() { return GetFile(); }
         public DocumentRecord GetVersionProperties() { return GetFile(); }
 
@@ -267,7 +267,7 @@ namespace ListExport
         // ---- ExportContext: the list being exported ----
         public static string __na125081a0ea7a5c88b26f709(this ExportContext list) { return RemoteSiteModel.RemoteObjectResolver.ListUrl(list.GetParentWeb(), list.List); }
         public static string BYp5WZ(this ExportContext list) { return list.GetTitle(); }
-        public static Guid __n75d6f53eed260574c386292f(this ExportContext list) { return list.GetId(); }
+        public static Guid GetObjectId(this ExportContext list) { return list.GetId(); }
         public static int __nc70b9b68fafe49b265fd7b7b(this ExportContext list) { return list.GetBaseTemplate(); }
         /// <summary>The web's time zone bias in minutes.</summary>
         public static int b3xyB(this ExportContext list) { return list.GetTimeZoneBias(); }

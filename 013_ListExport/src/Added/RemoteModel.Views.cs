@@ -30,7 +30,7 @@ namespace RemoteSiteModel
         public string BYp5WZ() { return _view.Title; }
         public bool IsHidden() { return _view.Hidden; }
         public Guid GetId() { return _view.ID; }
-        public Guid __n75d6f53eed260574c386292f() { return _view.ID; }
+        public Guid GetObjectId() { return _view.ID; }
 
         public __n0d77f28bb91e25be3b67b950 GetQuery() { return iNqwMZ(); }
         public string GetViewFields() { return __n7833a596e91f83b1fc5ecb62(); }

@@ -30,7 +30,7 @@ namespace ListExport
             // handled type, keeps "now" as its created and modified date when those dates are
             // applied in the finally block.
             bool result = false;
-            bool isToApplyFolderExportTime = false; Guid gWebId = ((spWeb != null) ? spWeb.__n75d6f53eed260574c386292f() : Guid.Empty);
+            bool isToApplyFolderExportTime = false; Guid gWebId = ((spWeb != null) ? spWeb.GetObjectId() : Guid.Empty);
             SharePointObjects.ExportItemInfo spItem = null;
             DateTime createdDateTime = DateTime.Now; DateTime modifiedDateTime = DateTime.Now;
             string parentFolderName; string destPath = destinationPath; string parentfolderPath = siteUrl; string fileName = siteUrl;

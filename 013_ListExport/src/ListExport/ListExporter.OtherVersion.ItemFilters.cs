@@ -32,7 +32,7 @@ namespace ListExport
         {
             bool hasError = false;
             bool folderCreated = false, isViewExport = false;
-            Guid parentId = parentFolder != null ? parentFolder.__n75d6f53eed260574c386292f() : Guid.Empty;
+            Guid parentId = parentFolder != null ? parentFolder.GetObjectId() : Guid.Empty;
             ExportBatch item = null;
             DateTime createdDate = DateTime.Now, modifiedDate = DateTime.Now;
             string target = folderPath;
@@ -63,7 +63,7 @@ namespace ListExport
                     // The GUID is wrapped in braces and the braces are then trimmed, so the
                     // directory name is the bare GUID text. The directory is created before the
                     // two RequestManager calls, which receive paths inside it.
-                    string module = System.IO.Path.Combine(qs, $"{{{item.GetList().__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
+                    string module = System.IO.Path.Combine(qs, $"{{{item.GetList().GetObjectId()}}}".TrimStart('{').TrimEnd('}'));
 
                     if (!Directory.Exists(module))
                     {
@@ -72,7 +72,7 @@ namespace ListExport
 
                     // Each batch item gets its own subdirectory under the module directory, named
                     // by its GUID.
-                    string item_dir = System.IO.Path.Combine(module, item.__n75d6f53eed260574c386292f().ToString());
+                    string item_dir = System.IO.Path.Combine(module, item.GetObjectId().ToString());
 
                     if (!Directory.Exists(item_dir))
                     {
@@ -95,7 +95,7 @@ namespace ListExport
                     isPhysicalFile = true;
                     sourceConvertedUrl = physicalFile.__na125081a0ea7a5c88b26f709();
 
-                    string library = System.IO.Path.Combine(qs, $"{{{physicalFile.__n75d6f53eed260574c386292f()}}}".TrimStart('{').TrimEnd('}'));
+                    string library = System.IO.Path.Combine(qs, $"{{{physicalFile.GetObjectId()}}}".TrimStart('{').TrimEnd('}'));
 
                     if (!Directory.Exists(library))
                     {
@@ -163,7 +163,7 @@ namespace ListExport
                 ListRootUrl = sourceConvertedUrl + a.ExportStrings.ј();
                 hk = itemPath;
                 hv = item.BYp5WZ();
-                yNelrZ = item.__n75d6f53eed260574c386292f().ToString();
+                yNelrZ = item.GetObjectId().ToString();
                 // These per-item status fields are reset here so that ExportToFile and everything
                 // after it see values from this item only, not from the previous call.
                 OOkLy = 1;

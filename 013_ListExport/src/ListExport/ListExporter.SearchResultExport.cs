@@ -262,7 +262,7 @@ namespace ListExport
                         tagName = tagName.Replace(StringTable.ReadText064(), owner.FormatOwnerName(sourceFileInstance.nQbPw()));
                         tagName = tagName.Replace(StringTable.ReadText065(), owner.FormatOwnerName(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
 
-                        tagName = tagName.Replace(StringTable.ReadText066(), sourceFileInstance.__n75d6f53eed260574c386292f().ToString());
+                        tagName = tagName.Replace(StringTable.ReadText066(), sourceFileInstance.GetObjectId().ToString());
                         tagName = tagName.Replace(StringTable.ReadText067(), sourceFileInstance.__n4c7869d08b6753c8fb8f4e0c().ToString());
                         tagName = tagName.Replace(StringTable.ReadStringAt10778Len20(), System.IO.Path.GetFileNameWithoutExtension(fileName));
 
@@ -271,7 +271,7 @@ namespace ListExport
                         if (fileVersion == null)
                             tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
                         else
-                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), fileVersion.__n75d6f53eed260574c386292f().ToString());
+                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), fileVersion.GetObjectId().ToString());
 
                         string folderPath;
                         // The folder token becomes the last segment of the file's directory path.
@@ -453,12 +453,12 @@ namespace ListExport
                 this.currentList = sourceList;
                 this.ppyWz = this.currentList.GetWeb();
                 this.pj = destinationUrl;
-                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
+                this._listGuid = sourceList.GetObjectId();
 
                 if (view != null)
                 {
                     this.yfvVX = view;
-                    this.viewGuid = view.__n75d6f53eed260574c386292f();
+                    this.viewGuid = view.GetObjectId();
                 }
 
                 // The filter text is captured once, at prepare time, so later changes to clImz do
@@ -717,7 +717,7 @@ namespace ListExport
                 this.pq = runnerCore;
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();
                 this.pp = destinationUrl;
-                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
+                this._listGuid = sourceList.GetObjectId();
                 this.QhSTl = parentENodePath;
 
                 this.ppyWz = this.pq.ppyWz;
@@ -725,7 +725,7 @@ namespace ListExport
 
                 if (view != null)
                 {
-                    this.viewGuid = view.__n75d6f53eed260574c386292f();
+                    this.viewGuid = view.GetObjectId();
                     this.yfvVX = view;
                 }
                 this.bIbmf = this.pq.clImz;

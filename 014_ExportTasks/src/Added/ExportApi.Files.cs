@@ -57,7 +57,7 @@ namespace ExportApi
         public string GetVersionUrl() => Target.VersionUrl;
 
         /// <summary>The version's id (512 per major version).</summary>
-        public double __n75d6f53eed260574c386292f() => Target.ID;
+        public double GetObjectId() => Target.ID;
 
         public string GetVersionLabel() => Target.VersionString;
 
@@ -93,7 +93,7 @@ namespace ExportApi
 
         public Task<Guid> GetUniqueIdAsync() => Target.UniqueId;
 
-        public string __n75d6f53eed260574c386292f() => Target.ID;
+        public string GetObjectId() => Target.ID;
 
         public string GetUIVersionString() => Target.UIVersionString;
 
@@ -288,7 +288,7 @@ namespace ExportApi
             this.name = name;
         }
 
-        public string __n75d6f53eed260574c386292f() => id;
+        public string GetObjectId() => id;
 
         public string GetItemName() => name;
 

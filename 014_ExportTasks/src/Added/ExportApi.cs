@@ -131,7 +131,7 @@ namespace ExportApi
 
         public string __n35486bd99d56c30be7b46863() => Web.Url;
 
-        public Guid __n75d6f53eed260574c386292f() => Web.ID;
+        public Guid GetObjectId() => Web.ID;
 
         public string ReadTitle() => Web.Title;
 
@@ -204,7 +204,7 @@ namespace ExportApi
         public string GetName() => List.Title;
 
         // The names the site exporter logs a list by: its id and title.
-        public Guid __n75d6f53eed260574c386292f() => List.ID;
+        public Guid GetObjectId() => List.ID;
 
         public string GetListTitle() => List.Title;
 

@@ -100,7 +100,7 @@ namespace ExportTasks
                 if (SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
                 {
                     localFilePath = Path.Combine(_DestinationFolder, _SubTask.SessionId.ToString(), fileName);
-                    _ZipFilePath = Path.Combine(_DestinationFolder, string.Concat(_ParentItem.__n75d6f53eed260574c386292f(), StringTable.ReadText271()));
+                    _ZipFilePath = Path.Combine(_DestinationFolder, string.Concat(_ParentItem.GetObjectId(), StringTable.ReadText271()));
                     // Reassigned after localFilePath is built, so WriteFileAsync and the later zip
                     // setup see the session subfolder.
                     _DestinationFolder = Path.Combine(_DestinationFolder, _SubTask.SessionId.ToString());
@@ -221,13 +221,13 @@ namespace ExportTasks
                 logEntry.ActionResolutionTip = _HyperActionRow.Title;
                 logEntry.ActionStatus = _HyperActionRow.Path;
                 logEntry.ActionItemType = _HyperActionRow.ItemCount;
-                logEntry.ActionID = _ParentItem.__n75d6f53eed260574c386292f();
+                logEntry.ActionID = _ParentItem.GetObjectId();
                 _SubTask.Session.LogItemRecord(logEntry);
             }
             catch (Exception ex)
             {
                 // The error log itself blocks on an async call through .Result.
-                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { _ParentItem.__n75d6f53eed260574c386292f(), _ParentItem.GetList().GetServerRelativePath().Result, ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.ReadTextAt15320Length48(), new string[] { _ParentItem.GetObjectId(), _ParentItem.GetList().GetServerRelativePath().Result, ex.Message });
             }
         }
  
@@ -248,7 +248,7 @@ namespace ExportTasks
                 _FileUpdateRow.SiteTitle = _LocalFilePath;
                 _FileUpdateRow.OutputFolder = _FileSize.ToString();
                 _FileUpdateRow.SiteUrl = _ParentItem.GetUIVersionString();
-                _FileUpdateRow.Status = _ParentItem.__n75d6f53eed260574c386292f();
+                _FileUpdateRow.Status = _ParentItem.GetObjectId();
                 _FileUpdateRow.ListUrl = _SubTask.ItemName;
                 _FileUpdateRow.ListDescription = _HyperActionRow.Path;
                 _FileUpdateRow.Level = 0;
@@ -273,7 +273,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { _ParentItem.__n75d6f53eed260574c386292f(), ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt23390Len54(), new string[] { _ParentItem.GetObjectId(), ex.Message });
             }
         }
 

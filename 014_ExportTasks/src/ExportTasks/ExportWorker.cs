@@ -77,7 +77,7 @@ namespace ExportTasks
                     // sets. For non-library lists it stays empty.
                     if (IsVersionSelected())
                     {
-                        task.VersionMap.Add(currentVersion.__n75d6f53eed260574c386292f().ToString(), currentVersion.GetVersionLabel());
+                        task.VersionMap.Add(currentVersion.GetObjectId().ToString(), currentVersion.GetVersionLabel());
                         if (SharePointListExporter.TaskSettings.FileOptions.ExportPhysicalFile)
                         {
                             if (versionFile.GetList().__n44743630dc4ac83e8f128480() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
@@ -127,7 +127,7 @@ namespace ExportTasks
                 if (task.ExportSettings.RuleExporter.ItemRuleText.Contains(StringTable.ReadTextAt32220Length100()) || task.ExportSettings.RuleExporter.ItemRuleText.Contains(StringTable.ReadTextAt18902Length90()))
                 {
                     string lastVersion = string.Empty;
-                    lastVersion = statistics.Items.Where((ItemVersionRecord i) => i.SourceUrl == task.SourceUrl && i.ItemId == versionFile.__n75d6f53eed260574c386292f()).Select((ItemVersionRecord i) => i.Version).FirstOrDefault();
+                    lastVersion = statistics.Items.Where((ItemVersionRecord i) => i.SourceUrl == task.SourceUrl && i.ItemId == versionFile.GetObjectId()).Select((ItemVersionRecord i) => i.Version).FirstOrDefault();
                     if (!string.IsNullOrEmpty(lastVersion))
                     {
                         double result = 0.0;
@@ -137,11 +137,11 @@ namespace ExportTasks
                         }
                         // Equal and lower versions are both rejected, so a version already
                         // exported is never exported again.
-                        if (currentVersion.__n75d6f53eed260574c386292f() < result)
+                        if (currentVersion.GetObjectId() < result)
                         {
                             return false;
                         }
-                        if (currentVersion.__n75d6f53eed260574c386292f() == result)
+                        if (currentVersion.GetObjectId() == result)
                         {
                             return false;
                         }
@@ -152,7 +152,7 @@ namespace ExportTasks
                     return true;
                 else if (SharePointListExporter.TaskSettings.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.RangeBasedOnMajorVersion)
                 {
-                    double version = Convert.ToDouble(currentVersion.__n75d6f53eed260574c386292f());
+                    double version = Convert.ToDouble(currentVersion.GetObjectId());
                     double startValue = 0.0;
                     double endValue = 0.0;
                     // Both bounds must be non-blank to take effect. If either is blank, the range
@@ -189,7 +189,7 @@ namespace ExportTasks
                 {
                     // Only versions that are exact multiples of 512 pass. For example, 1024 passes
                     // and 1025 does not.
-                    if (currentVersion.__n75d6f53eed260574c386292f() % 512.0 == 0.0)
+                    if (currentVersion.GetObjectId() % 512.0 == 0.0)
                     {
                         return true;
                     }
@@ -272,7 +272,7 @@ namespace ExportTasks
                 // value for this item.
                 if (!task.ExportSettings.TargetItem.FolderExportOptions.ImportTopLevelOnly && !task.ExportSettings.TargetItem.FolderExportOptions.ImportWithFolderStructure && !task.ExportSettings.TargetItem.FolderExportOptions.ImportFolderStructureOnly && !task.ExportSettings.TargetItem.FolderExportOptions.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.TargetItem.DynamicFolderColumn))
                 {
-                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.DynamicFolderColumn.Trim(), Convert.ToInt64(versionFile.__n75d6f53eed260574c386292f()));
+                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.TargetItem.DynamicFolderColumn.Trim(), Convert.ToInt64(versionFile.GetObjectId()));
                     if (FileExporter.IsUnsafeRelativePath(subFolder.TrimStart(new char[1] { '\\' })))
                     {
                         throw new InvalidOperationException();
@@ -679,7 +679,7 @@ namespace ExportTasks
                 // The row lookup uses the item id and the escaped source URL. Zero matches inserts
                 // a new row; otherwise the row is updated. Both commands bind the same six
                 // parameters.
-                string query = string.Format(StringTable.ReadText247() + versionFile.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + currentVersion.GetVersionUrl() + StringTable.ReadText249()));
+                string query = string.Format(StringTable.ReadText247() + versionFile.GetObjectId() + StringTable.ReadText248(), Converters.TextConverter.EscapeQueryLiteral(StringTable.ReadText249() + currentVersion.GetVersionUrl() + StringTable.ReadText249()));
                 int count = 0;
                 int matches = await task.Session.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), delegate
                 {
@@ -689,14 +689,14 @@ namespace ExportTasks
                 {
                     string cmdText = string.Format(StringTable.ReadText250(), StringTable.з());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.__n75d6f53eed260574c386292f());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.GetObjectId());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
                     // The version is stored as its ToString form. IsVersionSelected parses it back
                     // with double.TryParse.
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.__n75d6f53eed260574c386292f().ToString());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.GetObjectId().ToString());
                     await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
                     await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
@@ -704,12 +704,12 @@ namespace ExportTasks
                 {
                     string cmdText = string.Format(StringTable.ReadText255());
                     SQLiteCommand sQLiteCommand = new SQLiteCommand(cmdText);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.__n75d6f53eed260574c386292f());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), versionFile.GetObjectId());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), currentVersion.GetVersionUrl());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.__n75d6f53eed260574c386292f().ToString());
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), currentVersion.GetObjectId().ToString());
                     await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
                     await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
@@ -774,7 +774,7 @@ namespace ExportTasks
                     ActionResolutionTip = fileStatistics.Label,
                     ActionStatus = fileStatistics.Tag,
                     ActionItemType = fileStatistics.ItemCount,
-                    ActionID = versionFile.__n75d6f53eed260574c386292f()
+                    ActionID = versionFile.GetObjectId()
                 };
                 task.Session.LogItemRecord(entry);
             }
@@ -809,7 +809,7 @@ namespace ExportTasks
                 exportStatistics.SiteTitle = targetPath;
                 exportStatistics.OutputFolder = fileStatistics.ByteCount.ToString();
                 exportStatistics.SiteUrl = currentVersion.GetVersionLabel();
-                exportStatistics.Status = versionFile.__n75d6f53eed260574c386292f();
+                exportStatistics.Status = versionFile.GetObjectId();
                 exportStatistics.ListUrl = task.ItemName;
                 exportStatistics.Level = 0;
                 exportStatistics.Owner = "";

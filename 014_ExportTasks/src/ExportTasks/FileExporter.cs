@@ -45,7 +45,7 @@ namespace ExportTasks
                         this.LogGuid, 
                         App.Resources.StringTable.ReadText312(), 
                         App.Resources.StringTable.ReadText332(), 
-                        new string[] { App.Resources.StringTable.ReadText333(), this.ExportedFile.__n75d6f53eed260574c386292f(), await this.ExportedFile.GetServerRelativePath() }
+                        new string[] { App.Resources.StringTable.ReadText333(), this.ExportedFile.GetObjectId(), await this.ExportedFile.GetServerRelativePath() }
                     );
                 }
                 
@@ -352,7 +352,7 @@ namespace ExportTasks
                 // lookup.
                 if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.DynamicFolderColumn))
                 {
-                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.DynamicFolderColumn.Trim(), System.Convert.ToInt64(this.ExportedFile.__n75d6f53eed260574c386292f()));
+                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.DynamicFolderColumn.Trim(), System.Convert.ToInt64(this.ExportedFile.GetObjectId()));
                     columnDirectory = webDirectory;
                 }
 

@@ -137,7 +137,7 @@ namespace ExportTasks
 				this.timeZoneId = await this.session.GetWeb().GetLcidAsync();
 			}
 
-			ExportBatch batch = await GetVersionsAsync(session.__n75d6f53eed260574c386292f());
+			ExportBatch batch = await GetVersionsAsync(session.GetObjectId());
 			await BuildItemRecordsAsync(batch);
 		}
 
@@ -253,7 +253,7 @@ namespace ExportTasks
 								catch (Exception ex)
 								{
 									DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len64(),
-										session.__n75d6f53eed260574c386292f(), ex.Message);
+										session.GetObjectId(), ex.Message);
 								}
 							}
 							
@@ -270,7 +270,7 @@ namespace ExportTasks
 						catch (Exception ex)
 						{
 							DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt12160Len38(),
-								session.__n75d6f53eed260574c386292f(), ex.Message, ex.StackTrace);
+								session.GetObjectId(), ex.Message, ex.StackTrace);
 						}
 					}
 				}
@@ -288,7 +288,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), session.__n75d6f53eed260574c386292f(), StringTable.DecodeAt12160Len38(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), session.GetObjectId(), StringTable.DecodeAt12160Len38(),
 					ex.Message);
 			}
 		}
@@ -350,7 +350,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8308Len50(), session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8308Len50(), session.GetObjectId(), ex.Message);
 			}
 		}
 
@@ -385,7 +385,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt8974Len74(),
-					session.__n75d6f53eed260574c386292f(), ex.Message);
+					session.GetObjectId(), ex.Message);
 			}
 
 			return folder;
@@ -408,7 +408,7 @@ namespace ExportTasks
 					#region "-- Get File Version From Server --"
 					if(session.GetList() != null)
 					{
-						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, StringTable.ReadText006());
+						XmlNode versionNodes = await Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().GetObjectId().ToString(), listUrl, StringTable.ReadText006());
 
 						foreach (XmlElement versionElement in versionNodes.ChildNodes)
 						{
@@ -438,7 +438,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
+					StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, ex.Message);
 			}
 
 			return batch;
@@ -464,7 +464,7 @@ namespace ExportTasks
 					fieldAttribute = StringTable.ReadText005();
 				}
 
-				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
+				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.GetList().GetObjectId().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
 				if (fieldVersions == null)
 				{
 					return;
@@ -498,19 +498,19 @@ namespace ExportTasks
 			catch (SoapException ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(ex.Detail != null ? ex.Detail.OuterXml : string.Empty), ex.Message);
 			}
 			catch (Exception ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(), ex.Message);
 
 				if (ex.InnerException != null)
 				{
 					var innerException = ex.InnerException;
 					DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText009(),
-					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().__n75d6f53eed260574c386292f().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
+					StringTable.ReadText011(), StringTable.ReadText012() + session.GetList().GetObjectId().ToString(), StringTable.ReadText013() + listUrl, column.GetDisplayName(),
 					(innerException?.Message ?? StringTable.ReadText014()));
 				}
 			}
@@ -588,7 +588,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt6500Len64(),
-					session.__n75d6f53eed260574c386292f(), ex.Message, ex.StackTrace);
+					session.GetObjectId(), ex.Message, ex.StackTrace);
 			}
 		}
 
@@ -671,7 +671,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadText008(),
-					session.__n75d6f53eed260574c386292f(), ex.Message);
+					session.GetObjectId(), ex.Message);
 			}
 
 			return versionIndex;
@@ -695,7 +695,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt34624Length64(),
-					this.session.__n75d6f53eed260574c386292f(), ex.Message);
+					this.session.GetObjectId(), ex.Message);
 			}
 		}
 
@@ -724,7 +724,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt36050Length44(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt36050Length44(), this.session.GetObjectId(), ex.Message);
 			}
 		}
 
@@ -805,7 +805,7 @@ namespace ExportTasks
 						catch (Exception ex)
 						{
 							DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt31680Length48(),
-								session.__n75d6f53eed260574c386292f(), ex.Message);
+								session.GetObjectId(), ex.Message);
 						}
 					}
 					else if (field.GetFieldTypeName() == StringTable.DecodeAt19694Len24())
@@ -869,7 +869,7 @@ namespace ExportTasks
 			catch (Exception ex)
 			{
 				DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt30064Length28(),
-					session.__n75d6f53eed260574c386292f(), ex.Message);
+					session.GetObjectId(), ex.Message);
 			}
 
 			return result;
@@ -913,11 +913,11 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), ex.Message);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.GetObjectId(), ex.Message);
 			}
 
 			if (!string.IsNullOrWhiteSpace(moveError))
-				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.__n75d6f53eed260574c386292f(), moveError);
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.ReadTextAt26922Length74(), this.session.GetObjectId(), moveError);
 
 		}
 
@@ -1029,7 +1029,7 @@ namespace ExportTasks
 					}
 					catch (Exception ex)
 					{
-						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().ReadTitle(), fieldEntry.Key.GetInternalName(), session.__n75d6f53eed260574c386292f(),
+						DiagnosticLogger.GetActiveLogWriter().WriteError(exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), session.GetList().ReadTitle(), fieldEntry.Key.GetInternalName(), session.GetObjectId(),
 							ex.Message);
 					}
 				}
@@ -1042,7 +1042,7 @@ namespace ExportTasks
 				}
 
 				if (!string.IsNullOrEmpty(permissionName))
-					fields[StringTable.DecodeAt5230Len22()] = contentItems.Where(contentItem => contentItem.__n75d6f53eed260574c386292f().Equals(permissionName, StringComparison.InvariantCultureIgnoreCase)).Select(contentItem => contentItem.GetItemName()).FirstOrDefault();
+					fields[StringTable.DecodeAt5230Len22()] = contentItems.Where(contentItem => contentItem.GetObjectId().Equals(permissionName, StringComparison.InvariantCultureIgnoreCase)).Select(contentItem => contentItem.GetItemName()).FirstOrDefault();
 
 				records.Add(StringTable.Χ(), fields);
 
@@ -1075,7 +1075,7 @@ namespace ExportTasks
 			}
 			catch (Exception ex)
 			{
-				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), this.session.__n75d6f53eed260574c386292f(),
+				DiagnosticLogger.GetActiveLogWriter().WriteError(this.exportTask.LogId, StringTable.ReadText007(), StringTable.DecodeAt34838Len24(), this.session.GetObjectId(),
 					ex.Message);
 			}
 		}

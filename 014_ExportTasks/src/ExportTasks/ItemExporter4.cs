@@ -87,15 +87,15 @@ namespace ExportTasks
                             // The stack trace, the item's identifier and its second value are
                             // logged along with the message, so a failed item can be traced
                             // without stopping the run.
-                            DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(),
-                                StringTable.ReadText283(), new string[] { ex.StackTrace, item.__n75d6f53eed260574c386292f().ToString(),
+                            DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(),
+                                StringTable.ReadText283(), new string[] { ex.StackTrace, item.GetObjectId().ToString(),
                                     item.GetListTitle(), ex.Message });
                         }
                     }
                 }
                 catch (Exception ex)
                 {
-                    DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadText284(), new string[] { ex.Message });
+                    DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.ReadText284(), new string[] { ex.Message });
                 }
             }
             finally
@@ -152,7 +152,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt35400Length40(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.ReadTextAt35400Length40(), new string[] { ex.Message });
             }
         }
         private void _peopleMetadata()
@@ -182,7 +182,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.DecodeAt23390Len54(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.DecodeAt23390Len54(), new string[] { ex.Message });
             }
         }
         private void _peopleplanMetadata()
@@ -207,7 +207,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText282(), StringTable.ReadTextAt1314Length34(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText282(), StringTable.ReadTextAt1314Length34(), new string[] { ex.Message });
             }
         }
     }

@@ -64,7 +64,7 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText280(), StringTable.ReadText281(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText280(), StringTable.ReadText281(), new string[] { ex.Message });
             }
         }
 
@@ -87,7 +87,7 @@ namespace ExportTasks
             }
             catch (System.Exception ex)
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteError(context.__n75d6f53eed260574c386292f(), StringTable.ReadText280(), StringTable.ReadText311(), new string[] { ex.Message });
+                DiagnosticLogger.GetActiveLogWriter().WriteError(context.GetObjectId(), StringTable.ReadText280(), StringTable.ReadText311(), new string[] { ex.Message });
                 ifSuccess = false;
             }
             return ifSuccess;

@@ -42,7 +42,7 @@ namespace Pelvera.XPlica.Exporting
         public static string GetServiceListName(this IXPlicaList list) => list.List.Title;
 
         /// <summary>The list's id (the source item id of the report row).</summary>
-        public static Guid __n75d6f53eed260574c386292f(this IXPlicaList list) => list.List.ID;
+        public static Guid GetObjectId(this IXPlicaList list) => list.List.ID;
 
         /// <summary>Whether the list keeps drafts (minor versions): a new file then starts as a draft rather than pending.</summary>
         public static bool __n1c5b1d8e326d96069b1abf1a(this IXPlicaList list) => list.List.EnableMinorVersion;
@@ -81,7 +81,7 @@ namespace Pelvera.XPlica.Exporting
         /// <summary>The folder's list (whose URL is the report row's base URL).</summary>
         public static IXPlicaList __nd8854e557838932bfe799d76(this SPFolder folder) => new IXPlicaList(folder.ContainingList);
         /// <summary>The folder's item id.</summary>
-        public static int __n75d6f53eed260574c386292f(this SPFolder folder) => folder.ID;
+        public static int GetObjectId(this SPFolder folder) => folder.ID;
 
         /// <summary>Saves the folder's metadata set so far; false when the server refused it.</summary>
         public static bool SaveMetadata(this SPFolder folder)

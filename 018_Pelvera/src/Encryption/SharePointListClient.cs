@@ -682,7 +682,7 @@ namespace Encryption
 						ViewDetails tempDetail = new ViewDetails();
 
 						// The title is taken from a different member here than in AddView.
-						tempDetail.Title = viewDetail.__n75d6f53eed260574c386292f().ToString();
+						tempDetail.Title = viewDetail.GetObjectId().ToString();
 						tempDetail.ViewFields = fieldsList.ToArray();
 						tempDetail.ViewQuery = viewDetail.iNqwMZ().iNqwMZ();
 						tempDetail.ViewData = viewDetail.__n761527143db9ab933ea7622c();
@@ -1020,7 +1020,7 @@ namespace Encryption
 					try
 					{
 						// Targets the item by its id instead of by its reference.
-						atl.UpdateListItemByID(item.GetList().__na125081a0ea7a5c88b26f709(), item.__n75d6f53eed260574c386292f(), updateVersion, item.q132Z(string.Empty));
+						atl.UpdateListItemByID(item.GetList().__na125081a0ea7a5c88b26f709(), item.GetObjectId(), updateVersion, item.q132Z(string.Empty));
 					}
 					catch (Exception ex)
 					{

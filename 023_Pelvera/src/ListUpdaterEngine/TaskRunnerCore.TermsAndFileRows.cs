@@ -113,7 +113,7 @@ namespace ListUpdaterEngine
 							{
 								// new Guid throws FormatException if termGuid is not in GUID form.
 								// That message is then rethrown below as an ApplicationException.
-								termDetails = gt.rjzlR(spWeb.GetOwnerList().__n75d6f53eed260574c386292f(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
+								termDetails = gt.rjzlR(spWeb.GetOwnerList().GetObjectId(), spWeb.GetInternalName(), new Guid(termGuid), remainingPath);
 							}
 						}
 					}

@@ -933,7 +933,7 @@ namespace ListUpdaterEngine
                     {
 
                         updates.InnerXml = batch.ToString();
-                        listWebService.UpdateList(e.avz.__n75d6f53eed260574c386292f().ToString(), null, null, updates, null, e.avz.__nb51a80b70327edd44be69cbd().ToString());
+                        listWebService.UpdateList(e.avz.GetObjectId().ToString(), null, null, updates, null, e.avz.__nb51a80b70327edd44be69cbd().ToString());
                     }
                 }
             }

@@ -257,7 +257,7 @@ namespace ListUpdaterEngine {
                             parentPath = text.Substring(0, separatorIndex).Trim();
                         }
                     }
-                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.GetOwnerList().__n75d6f53eed260574c386292f(), field.GetInternalName(), label, lcid);
+                    Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails[] terms = fs.ra(field.GetOwnerList().GetObjectId(), field.GetInternalName(), label, lcid);
                     if (terms != null && terms.Length > 0) {
                         if (hasPath) {
                             foreach (Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails term in terms) {
@@ -363,7 +363,7 @@ namespace ListUpdaterEngine {
                 }
                 try {
                     if (canCreate && !string.IsNullOrEmpty(missingPath)) {
-                        created = fs.rjzlR(field.GetOwnerList().__n75d6f53eed260574c386292f(), field.GetInternalName(), new System.Guid(parentId), missingPath);
+                        created = fs.rjzlR(field.GetOwnerList().GetObjectId(), field.GetInternalName(), new System.Guid(parentId), missingPath);
                     }
                 } catch (System.Exception ex) {
                     failure = ex.Message;

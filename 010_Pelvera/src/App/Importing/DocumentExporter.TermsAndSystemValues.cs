@@ -102,7 +102,7 @@ namespace App.Importing
                     {
                         // currentTermId must parse as a Guid here. A malformed id throws inside
                         // this try, and the exception text becomes errorMessage.
-                        ret = TermStore.rjzlR(termCache.GetOwnerList().__n75d6f53eed260574c386292f(),
+                        ret = TermStore.rjzlR(termCache.GetOwnerList().GetObjectId(),
                                             termCache.GetInternalName(), new Guid(currentTermId),
                                             nonExistingLevelTerm, out errorMessage);
                     }

@@ -57,7 +57,7 @@ namespace App.Migration
                             // identifier and the bqn suffix, the same format as the history
                             // references below.
                             AssociationNode.Attributes[Strings.clo()].Value =
-                                string.Concat(Strings.bqm(), mappedList1.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedList1.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                         else
                         {
@@ -94,7 +94,7 @@ namespace App.Migration
 
                         DocumentFile assoXpcDoc1 = mappedList1.r0cFN(associationTypeName, string.Concat(assoLibDocLoc1, Strings.bme(), associationTypeName));
 
-                        AssociationNode.Attributes[Strings.clu()].Value = assoXpcDoc1.__n75d6f53eed260574c386292f().ToString();
+                        AssociationNode.Attributes[Strings.clu()].Value = assoXpcDoc1.GetObjectId().ToString();
                     }
 
                     if (mappedList1 != null && AssociationNode.Attributes[Strings.clv()] != null)
@@ -103,7 +103,7 @@ namespace App.Migration
                         // This is the same lookup as above, with the clw suffix added to both the
                         // file name and the path.
                         DocumentFile assoXpcDoc2 = mappedList1.r0cFN(string.Concat(associationTypeName, Strings.clw()), string.Concat(assoLibDocLoc2, Strings.bme(), associationTypeName, Strings.clw()));
-                        AssociationNode.Attributes[Strings.clv()].Value = assoXpcDoc2.__n75d6f53eed260574c386292f().ToString();
+                        AssociationNode.Attributes[Strings.clv()].Value = assoXpcDoc2.GetObjectId().ToString();
                     }
                 }
 
@@ -118,7 +118,7 @@ namespace App.Migration
                         if (mappedRefList != null)
                         {
                             historyNode.Attributes[Strings.cly()].Value =
-                                string.Concat(Strings.bqm(), mappedRefList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedRefList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                     }
 
@@ -130,7 +130,7 @@ namespace App.Migration
                         if (mappedList2 != null)
                         {
                             historyNode.Attributes[Strings.bsm()].Value =
-                                string.Concat(Strings.bqm(), mappedList2.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedList2.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                         else
                         {
@@ -140,7 +140,7 @@ namespace App.Migration
                             if (mappedList2 != null)
                             {
                                 historyNode.Attributes[Strings.bsm()].Value =
-                                    string.Concat(Strings.bqm(), mappedList2.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                    string.Concat(Strings.bqm(), mappedList2.GetObjectId().ToString().ToUpper(), Strings.bqn());
                             }
                             else
                             {
@@ -157,7 +157,7 @@ namespace App.Migration
                         if (mappedTaskList != null)
                         {
                             historyNode.Attributes[Strings.bsk()].Value =
-                                string.Concat(Strings.bqm(), mappedTaskList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                string.Concat(Strings.bqm(), mappedTaskList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                         }
                         else
                         {
@@ -165,7 +165,7 @@ namespace App.Migration
                             if (mappedTaskList != null)
                             {
                                 historyNode.Attributes[Strings.bsk()].Value =
-                                    string.Concat(Strings.bqm(), mappedTaskList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                    string.Concat(Strings.bqm(), mappedTaskList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                             }
                             else
                             {
@@ -580,14 +580,14 @@ namespace App.Migration
                             {
                                 // Rewritten references always use the ckp prefix, the upper-case
                                 // identifier and the bqn suffix.
-                                attr.Value = string.Concat(Strings.ckp(), mappedList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                attr.Value = string.Concat(Strings.ckp(), mappedList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                             }
                             else
                             {
                                 mappedList = QIpLJ(targetRequest, srcRefList);
                                 if (mappedList != null)
                                 {
-                                    attr.Value = string.Concat(Strings.ckp(), mappedList.__n75d6f53eed260574c386292f().ToString().ToUpper(), Strings.bqn());
+                                    attr.Value = string.Concat(Strings.ckp(), mappedList.GetObjectId().ToString().ToUpper(), Strings.bqn());
                                 }
                                 else
                                 {

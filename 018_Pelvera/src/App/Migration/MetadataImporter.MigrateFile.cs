@@ -96,9 +96,9 @@ namespace App.Migration
                         fileName = listItem.zer9I().RpBinZ();
                         sourceUrl = listItem.zer9I().__na125081a0ea7a5c88b26f709();
                         existingVersionLabel = sn(sourceUrl);
-                        dw = Strings.cmd() + listItem.__n75d6f53eed260574c386292f().ToString() + Strings.cil();
-                        eh = listItem.__n75d6f53eed260574c386292f().ToString();
-                        isMajorVersion = listItem.__n75d6f53eed260574c386292f().Minor == 0;
+                        dw = Strings.cmd() + listItem.GetObjectId().ToString() + Strings.cil();
+                        eh = listItem.GetObjectId().ToString();
+                        isMajorVersion = listItem.GetObjectId().Minor == 0;
                         SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
                         itemSize = ve(listItem.__naca6d4e37debfe7d592652fd());
                         wPSmDZ = listItem.__naca6d4e37debfe7d592652fd();
@@ -217,12 +217,12 @@ namespace App.Migration
                     {
                         // The first version of the history decides the new name. That is 1.0 when
                         // minor versions are off, or x.1 when they are on.
-                        if (isMajorVersion && listItem.__n75d6f53eed260574c386292f().Major == 1)
+                        if (isMajorVersion && listItem.GetObjectId().Major == 1)
                         {
                             targetFile = cIeY8Z(targetFile, exportItem);
                             km = targetFile.RpBinZ();
                         }
-                        else if (!isMajorVersion && listItem.__n75d6f53eed260574c386292f().Minor == 1)
+                        else if (!isMajorVersion && listItem.GetObjectId().Minor == 1)
                         {
                             targetFile = cIeY8Z(targetFile, exportItem);
                             km = targetFile.RpBinZ();
@@ -233,12 +233,12 @@ namespace App.Migration
                         {
                             // For ranged exports the version equal to VersionStartRange opens the
                             // new name instead of version 1.
-                            if (isMajorVersion && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
+                            if (isMajorVersion && listItem.GetObjectId().ToString() == ExportConfig.FileOptions.VersionStartRange)
                             {
                                 targetFile = cIeY8Z(targetFile, exportItem);
                                 km = targetFile.RpBinZ();
                             }
-                            else if (!isMajorVersion && listItem.__n75d6f53eed260574c386292f().ToString() == ExportConfig.FileOptions.VersionStartRange)
+                            else if (!isMajorVersion && listItem.GetObjectId().ToString() == ExportConfig.FileOptions.VersionStartRange)
                             {
                                 targetFile = cIeY8Z(targetFile, exportItem);
                                 km = targetFile.RpBinZ();
@@ -317,7 +317,7 @@ namespace App.Migration
 
                         using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().__n35486bd99d56c30be7b46863()))
                         {
-                            Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.__n75d6f53eed260574c386292f());
+                            Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.GetObjectId());
                             context.Load(list);
                             // The list is loaded first so its versioning flags are available
                             // before the file is created or fetched.
@@ -440,8 +440,8 @@ namespace App.Migration
                     if (ExportConfig.SharePointContentOptions.AlertOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.AlertOptions.Migrate
                         && (object)documentFile != null && (object)targetFile != null && (object)documentFile.__n0e1977c003de40bf4804af25() != null
                         && (object)targetFile.__n0e1977c003de40bf4804af25() != null && jr != null
-                        && !jr.ContainsKey(documentFile.__n0e1977c003de40bf4804af25().__n75d6f53eed260574c386292f()))
-                        jr.Add(documentFile.__n0e1977c003de40bf4804af25().__n75d6f53eed260574c386292f(), targetFile.__n0e1977c003de40bf4804af25().__n75d6f53eed260574c386292f());
+                        && !jr.ContainsKey(documentFile.__n0e1977c003de40bf4804af25().GetObjectId()))
+                        jr.Add(documentFile.__n0e1977c003de40bf4804af25().GetObjectId(), targetFile.__n0e1977c003de40bf4804af25().GetObjectId());
 
                     if (ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty

@@ -119,14 +119,14 @@ namespace App.Migration
                                                     // The resolved value is stored as an upper-cased
                                                     // string, because that is the form written into the
                                                     // subscription property further down.
-                                                    firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                    firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                 }
                                                 else
                                                 {
                                                     firstRef = QIpLJ(request, firstSource);
                                                     if (firstRef != null)
                                                     {
-                                                        firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
@@ -156,14 +156,14 @@ namespace App.Migration
                                                 secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                 if (secondRef != null)
                                                 {
-                                                    secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                    secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                 }
                                                 else
                                                 {
                                                     secondRef = QIpLJ(request, secondSource);
                                                     if (secondRef != null)
                                                     {
-                                                        secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
@@ -231,7 +231,7 @@ namespace App.Migration
                                                 // Existing subscriptions are read for that single
                                                 // list. A name already present on that list causes
                                                 // the skip below, whatever definition it belongs to.
-                                                WorkflowSubscriptionCollection listSubscriptions = workflowSubscriptionService.EnumerateSubscriptionsByList(SiteSettings.__n75d6f53eed260574c386292f());
+                                                WorkflowSubscriptionCollection listSubscriptions = workflowSubscriptionService.EnumerateSubscriptionsByList(SiteSettings.GetObjectId());
                                                 clientContext.Load(listSubscriptions);
                                                 clientContext.ExecuteQuery();
                                                 bool listSubscriptionExists = false;
@@ -256,14 +256,14 @@ namespace App.Migration
                                                     firstRef = ItemLookup.__n998eff0a2a508766b4abd925(firstSource.BYp5WZ());
                                                     if (firstRef != null)
                                                     {
-                                                        firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
                                                         firstRef = QIpLJ(request, firstSource);
                                                         if (firstRef != null)
                                                         {
-                                                            firstValue = firstRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                            firstValue = firstRef.GetObjectId().ToString().ToUpper();
                                                         }
                                                         else
                                                         {
@@ -283,14 +283,14 @@ namespace App.Migration
                                                     secondRef = ItemLookup.__n998eff0a2a508766b4abd925(secondSource.BYp5WZ());
                                                     if (secondRef != null)
                                                     {
-                                                        secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                        secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                     }
                                                     else
                                                     {
                                                         secondRef = QIpLJ(request, secondSource);
                                                         if (secondRef != null)
                                                         {
-                                                            secondValue = secondRef.__n75d6f53eed260574c386292f().ToString().ToUpper();
+                                                            secondValue = secondRef.GetObjectId().ToString().ToUpper();
                                                         }
                                                         else
                                                         {
@@ -326,7 +326,7 @@ namespace App.Migration
                                                 // List-type subscriptions always carry the list id
                                                 // as a property, in addition to the optional
                                                 // references.
-                                                workflowSubscription.SetProperty(Strings.bsq(), SiteSettings.__n75d6f53eed260574c386292f().ToString());
+                                                workflowSubscription.SetProperty(Strings.bsq(), SiteSettings.GetObjectId().ToString());
                                                 if (!string.IsNullOrEmpty(secondValue))
                                                 {
                                                     workflowSubscription.SetProperty(Strings.brl(), secondValue);
@@ -337,7 +337,7 @@ namespace App.Migration
                                                 }
                                                 // This queues the publish for the same list id used
                                                 // in the duplicate check above.
-                                                workflowSubscriptionService.PublishSubscriptionForList(workflowSubscription, SiteSettings.__n75d6f53eed260574c386292f());
+                                                workflowSubscriptionService.PublishSubscriptionForList(workflowSubscription, SiteSettings.GetObjectId());
                                                 try
                                                 {
                                                     // A failure on the server is logged under its own

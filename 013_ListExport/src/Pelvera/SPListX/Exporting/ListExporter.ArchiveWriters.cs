@@ -29,7 +29,7 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         else
                         {
-                            versionFolder = to.wJ3qdZ(sourceFileInstance, version.__n75d6f53eed260574c386292f().ToString());
+                            versionFolder = to.wJ3qdZ(sourceFileInstance, version.GetObjectId().ToString());
                         }
 
                         // The version folder is created eagerly, even if the file is later skipped
@@ -231,7 +231,7 @@ namespace Pelvera.SPListX.Exporting {
                         result = result.Replace("$ModifiedDate", sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString("dd-MM-yyyy"));
                         result = result.Replace("$FileName", to.DBT0IZ(sourceFileInstance.nQbPw()));
                         result = result.Replace("$Extension", to.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
-                        result = result.Replace("$MajorVersion", sourceFileInstance.__n75d6f53eed260574c386292f().ToString());
+                        result = result.Replace("$MajorVersion", sourceFileInstance.GetObjectId().ToString());
                         result = result.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
 
                         if (fileVersion == null)
@@ -240,7 +240,7 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         else
                         {
-                            result = result.Replace("$CurrentVersion", fileVersion.__n75d6f53eed260574c386292f().ToString());
+                            result = result.Replace("$CurrentVersion", fileVersion.GetObjectId().ToString());
                         }
 
                         if (result.Contains("$ParentFolderName"))
@@ -388,7 +388,7 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         else
                         {
-                            result = this.owner.wJ3qdZ(sourceFileInstance, version.__n75d6f53eed260574c386292f().ToString());
+                            result = this.owner.wJ3qdZ(sourceFileInstance, version.GetObjectId().ToString());
                         }
 
                         string fileNameToUse = String.Empty;
@@ -856,7 +856,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$GUID", Guid.NewGuid().ToString("N"));
                         tagToReplace = tagToReplace.Replace("$FileName", this.owner.DBT0IZ(sourceFileInstance.nQbPw()));
                         tagToReplace = tagToReplace.Replace("$Extension", this.owner.DBT0IZ(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
-                        tagToReplace = tagToReplace.Replace("$MajorVersion", sourceFileInstance.__n75d6f53eed260574c386292f().ToString());
+                        tagToReplace = tagToReplace.Replace("$MajorVersion", sourceFileInstance.GetObjectId().ToString());
                         tagToReplace = tagToReplace.Replace("$MinorVersion", sourceFileInstance.__n4c7869d08b6753c8fb8f4e0c().ToString());
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
 
@@ -866,7 +866,7 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         else
                         {
-                            tagToReplace = tagToReplace.Replace("$CurrentVersion", fileVersion.__n75d6f53eed260574c386292f().ToString());
+                            tagToReplace = tagToReplace.Replace("$CurrentVersion", fileVersion.GetObjectId().ToString());
                         }
 
                         if (tagToReplace.Contains("$ParentFolderName"))

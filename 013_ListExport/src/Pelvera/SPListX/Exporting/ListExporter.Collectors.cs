@@ -53,7 +53,7 @@ namespace Pelvera.SPListX.Exporting
                 mn = new __n0d77f28bb91e25be3b67b950();
                 if (viewInformation != null)
                 {
-                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();                    
+                    viewGuid = viewInformation.GetObjectId();                    
                 }                
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
@@ -434,7 +434,7 @@ namespace Pelvera.SPListX.Exporting
                 if (viewInformation != null)
                 {
                     // The view object is kept so OnCollect can pass it on to mBsTm.
-                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();
+                    viewGuid = viewInformation.GetObjectId();
                     yfvVX = viewInformation;
                 }
 
@@ -899,7 +899,7 @@ namespace Pelvera.SPListX.Exporting
                 ni = new __n0d77f28bb91e25be3b67b950();
                 if (viewInformation != null)
                 {
-                    viewGuid = viewInformation.__n75d6f53eed260574c386292f();
+                    viewGuid = viewInformation.GetObjectId();
                     yfvVX = viewInformation;
                 }
 

@@ -215,7 +215,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // failed with -7 and the method returns from inside
                                                 // the loop. The per-version finally and the outer
                                                 // finally blocks still run.
-                                                versionKey = wJ3qdZ(file, version.__n75d6f53eed260574c386292f().ToString());
+                                                versionKey = wJ3qdZ(file, version.GetObjectId().ToString());
 
                                                 if (__na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6.CanBeFileName(versionKey))
                                                 {
@@ -249,9 +249,9 @@ namespace Pelvera.SPListX.Exporting
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                          ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
+                                                          ql(-1, version.GetObjectId(), version.GetCreated()))
                                                     {
-                                                        ld = version.__n75d6f53eed260574c386292f().ToString();
+                                                        ld = version.GetObjectId().ToString();
                                                         jc = ot(version.__naca6d4e37debfe7d592652fd());
                                                         lc = jc.ToString();
 
@@ -759,13 +759,13 @@ namespace Pelvera.SPListX.Exporting
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||    
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
+                                                ql(-1, version.GetObjectId(), version.GetCreated()))
                                             {
 
                                                 isSkipped = false;
 
                                             
-                                            ld = version.__n75d6f53eed260574c386292f().ToString();
+                                            ld = version.GetObjectId().ToString();
 
                                             ly += 1;  
 
@@ -1090,7 +1090,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         writer = new ad(this);
-                        writer.OpenOrCreate(System.IO.Path.Combine(folderPath, item.__n75d6f53eed260574c386292f().ToString() + bg.adk()));
+                        writer.OpenOrCreate(System.IO.Path.Combine(folderPath, item.GetObjectId().ToString() + bg.adk()));
 
 
                         // Attachments are written loose into this staging folder and zipped once

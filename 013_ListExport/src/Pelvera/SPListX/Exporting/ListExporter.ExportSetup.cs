@@ -23,7 +23,7 @@ namespace Pelvera.SPListX.Exporting
             bool exportFileOnly = false;
             // A null parentItem gives Guid.Empty, and that value is passed on to pl and nw as the
             // parent id.
-            System.Guid parentId = ((parentItem != null) ? parentItem.__n75d6f53eed260574c386292f() : System.Guid.Empty);
+            System.Guid parentId = ((parentItem != null) ? parentItem.GetObjectId() : System.Guid.Empty);
             RemoteSiteModel.LibraryFolder location = null;
             // Both dates start as the current time. They are used only if the source is not a
             // location, for example for item metadata, where they are set to the current time

@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 					else
 					{
-						configOutFname = configOutFname.Replace(be.aho(), version.__n75d6f53eed260574c386292f().ToString());
+						configOutFname = configOutFname.Replace(be.aho(), version.GetObjectId().ToString());
 					}
 				}
 			}
@@ -178,7 +178,7 @@ namespace Pelvera.SPListX.Exporting
 					strValue = strValue.Replace(be.arm(), item.GetList().GetWeb().BYp5WZ());
 					strValue = strValue.Replace(be.ahj(), hc.PF7lmZ());
 					strValue = strValue.Replace(be.ahi(), DateTime.Now.ToString(be.ahd()));
-					strValue = strValue.Replace(be.bbb(), item.__n75d6f53eed260574c386292f().ToString());
+					strValue = strValue.Replace(be.bbb(), item.GetObjectId().ToString());
 
 					// Prefers the first property when it is present and otherwise falls back to
 					// the second. The fallback is read without a presence check and throws if that
@@ -341,7 +341,7 @@ namespace Pelvera.SPListX.Exporting
 						isVersionItem = true;
 						fileURL = streamVersionExport.__n35486bd99d56c30be7b46863();
 						dq = fileName;
-						dz = streamVersionExport.__n75d6f53eed260574c386292f().ToString();
+						dz = streamVersionExport.GetObjectId().ToString();
 						ge = mq(streamVersionExport.__naca6d4e37debfe7d592652fd());
 						dy = ge.ToString();
 

@@ -64,7 +64,7 @@ namespace Pelvera.SPListX.Exporting
                         isVersion = true;
                         sourceUrl = versionItem.__n35486bd99d56c30be7b46863();
                         dz = targetPath;
-                        ei = versionItem.__n75d6f53eed260574c386292f().ToString();
+                        ei = versionItem.GetObjectId().ToString();
                         gr = jq(versionItem.__naca6d4e37debfe7d592652fd());
                         eh = gr.ToString();
                         // A version's created date comes from its parent file, while its modified

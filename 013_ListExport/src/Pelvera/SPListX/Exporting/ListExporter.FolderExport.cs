@@ -340,7 +340,7 @@ namespace Pelvera.SPListX.Exporting {
         private bool ExportListRootFolder(bool createFolder, RemoteSiteModel.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = false;
             bool folderRequested = false;
-            System.Guid listId = list != null ? list.__n75d6f53eed260574c386292f() : System.Guid.Empty;
+            System.Guid listId = list != null ? list.GetObjectId() : System.Guid.Empty;
             string errorMessage = string.Empty;
             try {
                 try {
@@ -554,7 +554,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, string.Empty);
                         hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
@@ -596,7 +596,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     try {
                         try {
-                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
                             hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
                             LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
                         hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
                         LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});

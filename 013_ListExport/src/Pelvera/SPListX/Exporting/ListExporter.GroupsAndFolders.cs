@@ -210,7 +210,7 @@ namespace Pelvera.SPListX.Exporting
             bool folderProcessed = false;
             string errorMessage = string.Empty;
             bool folderCreated = false, exportItemFolder = false;
-            Guid itemId = listItem != null ? listItem.__n75d6f53eed260574c386292f() : Guid.Empty;
+            Guid itemId = listItem != null ? listItem.GetObjectId() : Guid.Empty;
             RemoteSiteModel.LibraryFolder folder = null;
             DateTime createdDate = DateTime.Now;
             DateTime modifiedDate = DateTime.Now;
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    itemRequest = new ListExporter.j(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
+                                    itemRequest = new ListExporter.j(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
                                     fy.SendRequest(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
+                                    alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
                                     fy.SendRequest(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
@@ -691,7 +691,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             try
                             {
-                                folderRequest = new ListExporter.k(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
+                                folderRequest = new ListExporter.k(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level, status.g1ReX());
                                 fy.SendRequest(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)

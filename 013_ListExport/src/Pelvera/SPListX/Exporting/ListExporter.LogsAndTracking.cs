@@ -797,7 +797,7 @@ namespace Pelvera.SPListX.Exporting
 
         private static string GetScopeValue(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
-            return scopes.__n75d6f53eed260574c386292f();
+            return scopes.GetObjectId();
         }
 
         private static bool IsMatchingScopeForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
@@ -807,7 +807,7 @@ namespace Pelvera.SPListX.Exporting
 
         private static string GetScopeValueForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
         {
-            return scopes.__n75d6f53eed260574c386292f();
+            return scopes.GetObjectId();
         }
 
         /// <summary>

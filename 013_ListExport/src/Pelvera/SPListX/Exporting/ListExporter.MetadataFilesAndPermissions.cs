@@ -273,7 +273,7 @@ namespace Pelvera.SPListX.Exporting
                                             {
                                                 metadataFileName = hw.Metadata.MetadataFileName;
                                                 metadataFileName = metadataFileName.Replace(bg.abs(), list.BYp5WZ());
-                                                metadataFileName = metadataFileName.Replace(bg.acj(), list.__n75d6f53eed260574c386292f().ToString());
+                                                metadataFileName = metadataFileName.Replace(bg.acj(), list.GetObjectId().ToString());
                                                 if (!string.IsNullOrEmpty(viewName))
                                                 {
                                                     {
@@ -344,7 +344,7 @@ namespace Pelvera.SPListX.Exporting
                                         // applies only when the connection reports true, both
                                         // membership and permission export are enabled, and the
                                         // list ID is not excluded through jn.
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()))
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
                                         {
                                             {
                                                 Parallel.Invoke
@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting
                                         // address does not end with the ayn suffix. When the
                                         // connection reports false, only a message is stored in
                                         // kz.
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);
@@ -593,10 +593,10 @@ namespace Pelvera.SPListX.Exporting
                                         else
                                         {
                                             {
-                                                metadataFileName = string.Format(bg.azi(), list.BYp5WZ(), list.__n75d6f53eed260574c386292f());
+                                                metadataFileName = string.Format(bg.azi(), list.BYp5WZ(), list.GetObjectId());
                                             }
                                         }
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()))
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()))
                                         {
                                             {
                                                 Parallel.Invoke
@@ -719,7 +719,7 @@ namespace Pelvera.SPListX.Exporting
                                         li = new List<ListViewInformation>();
                                         lu++;
                                         iq = kn;
-                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.GetObjectId().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
                                         {
                                             {
                                                 op(list);

@@ -200,13 +200,13 @@ namespace Pelvera.SPListX.Exporting
                 currentList = sourceList;
                 ppyWz = currentList.GetWeb();
                 tw = destinationUrl;
-                _listGuid = sourceList.__n75d6f53eed260574c386292f();
+                _listGuid = sourceList.GetObjectId();
 
                 // When view is null, yfvVX and viewGuid keep whatever they held before this call.
                 if (view != null)
                 {
                     yfvVX = view;
-                    viewGuid = view.__n75d6f53eed260574c386292f();
+                    viewGuid = view.GetObjectId();
                 }
 
                 // The custom filter is copied once here. A later change to the runner's value is
@@ -898,7 +898,7 @@ namespace Pelvera.SPListX.Exporting
                 // over.
                 parentExporter.jh = string.Empty;
 
-                return parentExporter.qb(parentExporter.currentList, zu.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.currentList, zu.GetObjectId().ToString());
             }
         }
 
@@ -908,7 +908,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 parentExporter.jh = string.Empty;
 
-                return parentExporter.qb(parentExporter.currentList, zw.__n75d6f53eed260574c386292f().ToString());
+                return parentExporter.qb(parentExporter.currentList, zw.GetObjectId().ToString());
             }
         }
 

@@ -85,7 +85,7 @@ namespace Pelvera.SPListX.Exporting
                             }
 
                             String metadataFileName = string.Empty;
-                            metadataFileName = string.Format(b.ar.agl(), p_list.BYp5WZ(), p_list.__n75d6f53eed260574c386292f());
+                            metadataFileName = string.Format(b.ar.agl(), p_list.BYp5WZ(), p_list.GetObjectId());
 
                             // The stamp is added before the full path is built, so the existence
                             // checks and the resume lookup below use the stamped name.
@@ -96,7 +96,7 @@ namespace Pelvera.SPListX.Exporting
 
                             if (this.ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.CreateMembersipFile && this.fz.PermissionOptions.ExportPermission)
                             {
-                                if (!hb.Contains(p_list.__n75d6f53eed260574c386292f().ToString()))
+                                if (!hb.Contains(p_list.GetObjectId().ToString()))
                                 {
                                     // Parallel.Invoke returns only after kK finishes, so this work
                                     // is done before the metadata file is opened. It happens only
@@ -185,7 +185,7 @@ namespace Pelvera.SPListX.Exporting
                             // not already in hb.
                             if (this.ppyWz.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
                             {
-                                if (!hb.Contains(p_list.__n75d6f53eed260574c386292f().ToString()))
+                                if (!hb.Contains(p_list.GetObjectId().ToString()))
                                 {
                                     this.jn(p_list);
                                 }
@@ -606,7 +606,7 @@ namespace Pelvera.SPListX.Exporting
                                     try
                                     {
                                         exportedFileName = p_fileName;
-                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_versionItemSPListX.__n75d6f53eed260574c386292f().ToString());
+                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_versionItemSPListX.GetObjectId().ToString());
                                         // A version folder name that fails validation ends the
                                         // whole item, not just this version. Status becomes -7 and
                                         // the method returns, so no later version and no latest
@@ -641,7 +641,7 @@ namespace Pelvera.SPListX.Exporting
                                                 || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificVersions
                                                 || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificDateVersions
                                                     || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.MajorVersions)
-                                                        && lc(-1, t_versionItemSPListX.__n75d6f53eed260574c386292f(), t_versionItemSPListX.GetCreated()))
+                                                        && lc(-1, t_versionItemSPListX.GetObjectId(), t_versionItemSPListX.GetCreated()))
                                             {
                                                 // Without version folders, every version goes to the
                                                 // item folder under the same name unless
@@ -654,7 +654,7 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     versionExportPath = p_itemExportPath;
                                                 }
-                                                this.ei = t_versionItemSPListX.__n75d6f53eed260574c386292f().ToString();
+                                                this.ei = t_versionItemSPListX.GetObjectId().ToString();
                                                 this.gr = jq(t_versionItemSPListX.__naca6d4e37debfe7d592652fd());
                                                 this.eh = this.gr.ToString();
                                                 fd++;

@@ -24,7 +24,7 @@ namespace Pelvera.SPListX.Exporting
             bool alreadyExportedVersionFound = false;
             // id is Guid.Empty when no flag object is passed. The view-export subfolder branch
             // further down requires a non-empty id.
-            Guid id = listItemHasFolderStructureInformationFlag != null ? listItemHasFolderStructureInformationFlag.__n75d6f53eed260574c386292f() : Guid.Empty;
+            Guid id = listItemHasFolderStructureInformationFlag != null ? listItemHasFolderStructureInformationFlag.GetObjectId() : Guid.Empty;
             RemoteSiteModel.LibraryFolder listItem = null;
             DateTime createdDate, modifiedDate;
             createdDate = DateTime.Now;
@@ -641,7 +641,7 @@ namespace Pelvera.SPListX.Exporting
                             try
                             {
                                 itemsRequest = new ListCollector<t>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                    currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
+                                    currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
                             catch (Exception exc)
@@ -701,7 +701,7 @@ namespace Pelvera.SPListX.Exporting
                             try
                             {
                                 userItemsRequest = new ListCollector<p>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                    currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
+                                    currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException e)
@@ -776,7 +776,7 @@ namespace Pelvera.SPListX.Exporting
                         try
                         {
                             foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
+                                currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
                             hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
                         catch (System.Web.Services.Protocols.SoapException e)

@@ -769,9 +769,9 @@ namespace Pelvera.SPListX.Exporting
                             }
                             fileScope.metadataFileName = string.Empty;
                             if (!String.IsNullOrEmpty(viewScope.Bmtde))
-                                fileScope.metadataFileName = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f(), kb(viewScope.Bmtde));
+                                fileScope.metadataFileName = String.Format(b.ar.ags(), eListManager.BYp5WZ(), eListManager.GetObjectId(), kb(viewScope.Bmtde));
                             else
-                                fileScope.metadataFileName = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.__n75d6f53eed260574c386292f());
+                                fileScope.metadataFileName = String.Format(b.ar.agl(), eListManager.BYp5WZ(), eListManager.GetObjectId());
 
                             // The timestamp is added to the name before the existence check below.
                             // This means a timestamped name usually points to a new file rather
@@ -784,7 +784,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // hb tracks lists whose permissions were already handled. It is
                                 // cleared at the start of each RunTask.
-                                if (!hb.Contains(eListManager.__n75d6f53eed260574c386292f().ToString()))
+                                if (!hb.Contains(eListManager.GetObjectId().ToString()))
                                 {
                                     // Parallel.Invoke blocks until uh finishes, so the membership
                                     // file is complete before the metadata file is opened.
@@ -856,7 +856,7 @@ namespace Pelvera.SPListX.Exporting
 
                             if (ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
                             {
-                                 if (!hb.Contains(eListManager.__n75d6f53eed260574c386292f().ToString()))
+                                 if (!hb.Contains(eListManager.GetObjectId().ToString()))
                                 {
                                     jn(eListManager);
                                 }

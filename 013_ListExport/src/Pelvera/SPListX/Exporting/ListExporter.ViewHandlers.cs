@@ -312,7 +312,7 @@ namespace Pelvera.SPListX.Exporting
 				if (view != null)
 				{
 					yfvVX = view;
-					viewGuid = view.__n75d6f53eed260574c386292f();
+					viewGuid = view.GetObjectId();
 				}
 				bIbmf = td.clImz;
 			}
@@ -442,13 +442,13 @@ namespace Pelvera.SPListX.Exporting
 				// core, not from sourceList.
 				th = sourceList.__na125081a0ea7a5c88b26f709();
 				ti = destinationUrl;
-				_listGuid = sourceList.__n75d6f53eed260574c386292f();
+				_listGuid = sourceList.GetObjectId();
 				QhSTl = parentENodePath;
 				ppyWz = tj.ppyWz;
 				currentList = tj.currentList;
 				if (view != null)
 				{
-					viewGuid = view.__n75d6f53eed260574c386292f();
+					viewGuid = view.GetObjectId();
 					yfvVX = view;
 				}
 				bIbmf = tj.clImz;

@@ -80,7 +80,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 			_actionSourceBaseURL = sourceFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
 			_actionDestination = targetFolder.__na125081a0ea7a5c88b26f709();
 			_actionDestinationBaseURL = targetFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-			_actionSorceItemID = sourceFolder.__n75d6f53eed260574c386292f().ToString();
+			_actionSorceItemID = sourceFolder.GetObjectId().ToString();
 			_actionResult = 0;
 			_actionRemarks = "";
 			_actionStatus = "";
@@ -350,7 +350,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
 									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
-									_actionSorceItemID = _sourceList.__n75d6f53eed260574c386292f().ToString();
+									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
 									foreach (string error in associationErrors)
 									{
@@ -453,7 +453,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
 									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
-									_actionSorceItemID = _sourceList.__n75d6f53eed260574c386292f().ToString();
+									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
 									foreach (string error in associationErrors)
 									{
@@ -561,7 +561,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									_actionSourceBaseURL = _sourceList.__na125081a0ea7a5c88b26f709();
 									_actionDestinationBaseURL = _destinationList.__na125081a0ea7a5c88b26f709();
 									_actionStatus = ResourceStrings.bke() + contentTypeName + ResourceStrings.bkf();
-									_actionSorceItemID = _sourceList.__n75d6f53eed260574c386292f().ToString();
+									_actionSorceItemID = _sourceList.GetObjectId().ToString();
 									StringBuilder stringBuilder = new StringBuilder();
 									foreach (string error in associationErrors)
 									{

@@ -115,8 +115,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                             // PreviousVersions copies every version. The other
                                             // types copy a version only when haspreviousversion
                                             // accepts its index, number and time.
-                                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || haspreviousversion(startindex, version.__n75d6f53eed260574c386292f(), version.GetCreated())) {
-                                                sVersion = version.__n75d6f53eed260574c386292f().ToString();
+                                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || haspreviousversion(startindex, version.GetObjectId(), version.GetCreated())) {
+                                                sVersion = version.GetObjectId().ToString();
                                                 sMigrationLogID = currentimportingitemid.ToString();
                                                 totalprevversions++;
                                                 processedprogress += currentimportingitemid;
@@ -704,11 +704,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         spversion_f = spitemad as r61hVZ.__n756cad307ad31af100b55407;
                         item_Name = spversion_f.zer9I().RpBinZ();
                         item_Path = spversion_f.zer9I().__na125081a0ea7a5c88b26f709();
-                        sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ + spversion_f.__n75d6f53eed260574c386292f().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxabZ;
-                        sVersion = spversion_f.__n75d6f53eed260574c386292f().ToString();
+                        sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwzbZ + spversion_f.GetObjectId().ToString() + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqxabZ;
+                        sVersion = spversion_f.GetObjectId().ToString();
                         // A version counts as major when its minor part is 0. For example, 3.0 is
                         // major and 3.2 is not.
-                        sIsMajorVersion = spversion_f.__n75d6f53eed260574c386292f().Minor == 0;
+                        sIsMajorVersion = spversion_f.GetObjectId().Minor == 0;
                         sVersionLevel = spversion_f.__n53024a1aa48d930a7d22293a();
                         sIsInSecondaryStorage = spversion_f.zer9I().__n0fc594b1c5bd7c30c6eac959();
                         sModifiedTime = spversion_f.GetCreated();
