@@ -536,7 +536,7 @@ namespace ListExport
             public bool HasListItemVersioning() { return Options.ExportItemPermissions; }
             public string GetSiteUrl() { return owner.currentList.GetWebUrl(); }
             public object GetCurrentItem() { return owner.currentList; }
-            public Pelvera.SharePoint.Remoting.SPVersion __nb51a80b70327edd44be69cbd() { return owner.currentList.GetParentWeb().Version; }
+            public Pelvera.SharePoint.Remoting.SPVersion GetObjectVersion() { return owner.currentList.GetParentWeb().Version; }
 
             private SiteUserGroup.UserGroupDataTable userGroups;
 

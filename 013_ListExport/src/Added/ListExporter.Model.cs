@@ -69,7 +69,7 @@ namespace RemoteSiteModel
         public int GetObjectId() { return _file.ID; }
         public string __n4c7869d08b6753c8fb8f4e0c() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
         public string GetId() { return UniqueIds.From(_file.ListItemProperties).ToString(); }
-        public System.Version __nb51a80b70327edd44be69cbd() { return _file.Version; }
+        public System.Version GetObjectVersion() { return _file.Version; }
         /// <summary>True where the document exists on the server (it has its dates).</summary>
         public bool __ncaf97de34d89f8a7e0b0c006() { return _file.Exists; }
         public bool IsExportable() { return _file.Exists; }
@@ -331,7 +331,7 @@ namespace ListExport
         // ---- ListNode: a web ----
         public static string __n35486bd99d56c30be7b46863(this ListNode node) { return node.Web.Url; }
         public static string BYp5WZ(this ListNode node) { return node.Web.Title; }
-        public static SPVersion __nb51a80b70327edd44be69cbd(this ListNode node) { return node.Web.Version; }
+        public static SPVersion GetObjectVersion(this ListNode node) { return node.Web.Version; }
 
         /// <summary>The lists of the web.</summary>
         public static WebListCollection GetLists(this ListNode node)

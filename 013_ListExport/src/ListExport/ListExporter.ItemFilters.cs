@@ -41,7 +41,7 @@ namespace ListExport
 
             if (_exportSettings.PermissionOptions.ExportPermission)
             {
-                this.userDomain = CurrentFieldInfo.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString();
+                this.userDomain = CurrentFieldInfo.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString();
             }
 
             try

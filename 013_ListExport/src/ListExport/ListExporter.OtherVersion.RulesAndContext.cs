@@ -107,7 +107,7 @@ namespace ListExport
                         // The row has to be filled before the field values are added and before
                         // the rule runs, because EvaluateRule tests the row as it stands at that
                         // moment.
-                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.__nb51a80b70327edd44be69cbd().ToString());
+                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.GetObjectVersion().ToString());
 
                         string propValue2 = string.Empty;
                         this.FillFieldValues(lstProperty);
@@ -179,7 +179,7 @@ namespace ListExport
                         ReplaceTokens(lstProperty);
                         string painAway = string.Empty;
 
-                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.__nb51a80b70327edd44be69cbd().ToString());
+                        FillExportRow(ItemCreatedDate, ItemModifiedDate, ItemNumber, FileName2, Author, FileExtension, FileNameWithoutExtension, ModifiedBy, ItemDescription, ItemPath, WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, lstProperty.GetObjectVersion().ToString());
                         this.FillJobFieldValues(lstProperty);
 
                         MetadataRuleValidationResult metadataRuleValidationResult = EvaluateRule(out painAway, ItemFilter, ItemAltFilter);

@@ -187,7 +187,7 @@ namespace ExportApi
 
         public static void CheckState() => SPClaimsContext.WaitIfThrottled();
 
-        public SPVersionFamily __nb51a80b70327edd44be69cbd() => GetVersionFamily();
+        public SPVersionFamily GetObjectVersion() => GetVersionFamily();
 
         /// <summary>A GET of the address with the signed-in context (the response is the caller's).</summary>
         public Task<System.Net.Http.HttpResponseMessage> GetAsync(string url, System.Net.Http.HttpCompletionOption completionOption, System.Threading.CancellationToken token) => Context.GetAsyncWithRetry(url, completionOption, token);

@@ -376,7 +376,7 @@ namespace ExportTasks
 
                 // The byte totals receive the on-disk size a second time only when this value is 2
                 // or lower.
-                if ((int)_Hooks.__nb51a80b70327edd44be69cbd() <= 2)
+                if ((int)_Hooks.GetObjectVersion() <= 2)
                 {
                     Interlocked.Add(ref _SubTask.Session.ExpectedStatistics.TotalByteCount, _FileSize);
                     Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _FileSize);

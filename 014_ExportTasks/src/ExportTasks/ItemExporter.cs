@@ -178,7 +178,7 @@ namespace ExportTasks
 
 							fields.Add(StringTable.ReadText358(), string.Empty);
 
-							if (this.version.__nb51a80b70327edd44be69cbd() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
+							if (this.version.GetObjectVersion() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
 							{
 								// Fetched once and reused for every later version of the item.
 								if(siteProperties == null)
@@ -210,7 +210,7 @@ namespace ExportTasks
 
 									// For versions up to and including WSS2013 the inherited
 									// column is still written, but always empty.
-									if (this.version.__nb51a80b70327edd44be69cbd() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
+									if (this.version.GetObjectVersion() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
 									{
 										inheritedValue = (await this.session.HasUniquePermissionsAsync()) ? StringTable.Τ() : StringTable.Υ();
 									}
@@ -968,7 +968,7 @@ namespace ExportTasks
 				fields.Add(StringTable.Σ(), this.destination);
 				fields.Add(StringTable.ReadText358(), this.destination);
 
-				if (this.version.__nb51a80b70327edd44be69cbd() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
+				if (this.version.GetObjectVersion() == Pelvera.SharePoint.Core.SPVersionFamily.SPO)
 				{
 					siteProperties = this.session.GetSharingLinks();
 					fields.Add(StringTable.ReadText353(), (this.siteProperties.ContainsKey(StringTable.DecodeAt20972Len12()) ? this.siteProperties[StringTable.DecodeAt20972Len12()] : ""));
@@ -995,7 +995,7 @@ namespace ExportTasks
 						{
 							string inheritedProperty = string.Empty;
 
-							if (this.version.__nb51a80b70327edd44be69cbd() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
+							if (this.version.GetObjectVersion() > Pelvera.SharePoint.Core.SPVersionFamily.WSS2013)
 							{
 								inheritedProperty = (await this.session.HasUniquePermissionsAsync()) ? StringTable.Τ() : StringTable.Υ();
 							}

@@ -96,7 +96,7 @@ namespace Pelvera.XPlica.Exporting
         public static string StageMetadataValue(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
 
         // The web's server version, and its family (.ContentTypeAndApproval compares it as a number: above 1 is 2010 or later).
-        public static SPVersion __nb51a80b70327edd44be69cbd(this SPWeb web) => web.Version;
+        public static SPVersion GetObjectVersion(this SPWeb web) => web.Version;
         public static SPVersionFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) => version.Family;
     }
 }

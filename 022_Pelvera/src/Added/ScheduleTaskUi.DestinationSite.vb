@@ -137,7 +137,7 @@ Namespace RemoteSiteModel
         End Function
 
         ''' <summary>The version of the web's server.</summary>
-        Public Function __nb51a80b70327edd44be69cbd() As ServerVersion
+        Public Function GetObjectVersion() As ServerVersion
             Return New ServerVersion(_web.Version)
         End Function
 

@@ -1047,7 +1047,7 @@ namespace ListUpdaterEngine
                         {
                             jo = this.gr.GetWeb().__n35486bd99d56c30be7b46863();
                             jp = this.gr.BYp5WZ();
-                            jn = this.gr.__nb51a80b70327edd44be69cbd().ToString();
+                            jn = this.gr.GetObjectVersion().ToString();
                         }
                         else
                         {

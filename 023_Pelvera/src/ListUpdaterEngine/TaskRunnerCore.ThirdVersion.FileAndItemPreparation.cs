@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
 
             // The chain reads the item's site version family. On SharePoint Online with a dv, the
             // status is resolved again even when jw already reported an error.
-            bool isOnline = item.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
+            bool isOnline = item.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
             if (approvalStatusError == "" || (isOnline && dv != null))
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
@@ -570,7 +570,7 @@ namespace ListUpdaterEngine
             ed = file.__ncaf97de34d89f8a7e0b0c006();
             if (ed)
             {
-                hd = file.__nb51a80b70327edd44be69cbd().ToString();
+                hd = file.GetObjectVersion().ToString();
             }
             pXiaR();
             ApplyMetadata(file, key);
@@ -774,7 +774,7 @@ namespace ListUpdaterEngine
             ed = item.__ncaf97de34d89f8a7e0b0c006();
             if (ed)
             {
-                hd = item.__nb51a80b70327edd44be69cbd().ToString();
+                hd = item.GetObjectVersion().ToString();
             }
             pXiaR();
             ApplyMetadata(item, key);

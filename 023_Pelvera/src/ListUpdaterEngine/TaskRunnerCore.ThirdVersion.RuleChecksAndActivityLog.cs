@@ -773,7 +773,7 @@ namespace ListUpdaterEngine
                         {
                             he = fq.GetWeb().__n35486bd99d56c30be7b46863();
                             hf = fq.BYp5WZ();
-                            hd = fq.__nb51a80b70327edd44be69cbd().ToString();
+                            hd = fq.GetObjectVersion().ToString();
                         }
                         else
                         {
@@ -933,7 +933,7 @@ namespace ListUpdaterEngine
                     {
 
                         updates.InnerXml = batch.ToString();
-                        listWebService.UpdateList(e.avz.GetObjectId().ToString(), null, null, updates, null, e.avz.__nb51a80b70327edd44be69cbd().ToString());
+                        listWebService.UpdateList(e.avz.GetObjectId().ToString(), null, null, updates, null, e.avz.GetObjectVersion().ToString());
                     }
                 }
             }

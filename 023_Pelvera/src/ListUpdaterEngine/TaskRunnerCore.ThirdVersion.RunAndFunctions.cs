@@ -167,7 +167,7 @@ namespace ListUpdaterEngine
                 if (listObject != null)
                 {
 
-                    if (site.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() != Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007 && environment == SharePointEnvironment.SPOnline)
+                    if (site.GetObjectVersion().__n1c94c7bc37d47bde89cffede() != Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007 && environment == SharePointEnvironment.SPOnline)
                     {
                         try
                         {

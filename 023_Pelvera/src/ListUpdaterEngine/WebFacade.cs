@@ -955,7 +955,7 @@ namespace ListUpdaterEngine
                 }
 
                 _retValue = colItem.SaveMetadata();
-                _UpdateSuccessMsg = colItem.__nb51a80b70327edd44be69cbd().ToString();
+                _UpdateSuccessMsg = colItem.GetObjectVersion().ToString();
                 _exceptionMsg = colItem.__naca6d4e37debfe7d592652fd().ToString();
             }
             catch (Exception _ex)
@@ -1030,7 +1030,7 @@ namespace ListUpdaterEngine
                 _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
                 UpdateColumnNames(File);
 
-                if (_dockitListManagement.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
+                if (_dockitListManagement.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
                 {
                     libraryItem = GetMetadataUpdateDetails(File);
 
@@ -1092,7 +1092,7 @@ namespace ListUpdaterEngine
                     }
 
                     File.ResetStatus();
-                    _UpdateSuccessMsg = File.__nb51a80b70327edd44be69cbd().ToString();
+                    _UpdateSuccessMsg = File.GetObjectVersion().ToString();
 
                     // A failed version log does not fail the update; it is only added to the
                     // exception message.
@@ -1109,7 +1109,7 @@ namespace ListUpdaterEngine
                 // The status is reset and the success text is read again on every path, which
                 // overwrites the value set in the recently-updated branch.
                 File.ResetStatus();
-                _UpdateSuccessMsg = File.__nb51a80b70327edd44be69cbd().ToString();
+                _UpdateSuccessMsg = File.GetObjectVersion().ToString();
             }
             catch (Exception _ex)
             {

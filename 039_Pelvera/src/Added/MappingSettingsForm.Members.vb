@@ -374,7 +374,7 @@ Namespace RemoteSiteModel
             Return web.Url
         End Function
 
-        Public Function __nb51a80b70327edd44be69cbd() As Pelvera.SharePoint.Remoting.SPVersion
+        Public Function GetObjectVersion() As Pelvera.SharePoint.Remoting.SPVersion
             Return web.Version
         End Function
 

@@ -105,7 +105,7 @@ namespace App.Importing
 									// The call through eq is used only for the Hosted version
 									// family. Every other family goes through the item's own
 									// method.
-									if (eq != null && eq.cwf && fa.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Hosted)
+									if (eq != null && eq.cwf && fa.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Hosted)
 									{
 										isImported = eq.aha(spTargetItem.__nd8854e557838932bfe799d76().RelativeUrl, fileSystemInfo.Id, spTargetItem.RpBinZ(), true);
 									}
@@ -804,7 +804,7 @@ namespace App.Importing
 					webObj.ResetStatus();
 					// The size is converted to a long before being passed to BytesToKilobytes.
 					errorLog.Weight = BytesToKilobytes(Convert.ToInt64(webObj.__naca6d4e37debfe7d592652fd()));
-					errorLog.Status = webObj.__nb51a80b70327edd44be69cbd().ToString();
+					errorLog.Status = webObj.GetObjectVersion().ToString();
 					errorLog.Tag = reportMsg;
 					errorLog.Category = startProStat;
 					errorLog.Priority = itemPriority;

@@ -296,8 +296,8 @@ namespace App.Migration
                     // The history file is rewritten and uploaded only when the source site is
                     // SPV15 and the target is a later family. Otherwise it is only read, and its
                     // XML is kept for the export record.
-                    if (ConnectionSettings.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
-                        (int)targetRequest.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                    if (ConnectionSettings.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
+                        (int)targetRequest.GetObjectVersion().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
                     {
                         NormalizeAttributeValues(SourceWfDetails, SrcWfName, ref srcAssoXmlDoc);
 
@@ -344,7 +344,7 @@ namespace App.Migration
                 // This runs only after the association file has been uploaded and the history file
                 // handled. It passes those two files' identifiers as strings, so the definition
                 // document can point at them.
-                RewriteSingleReferences(assoXpcDoc.__nb51a80b70327edd44be69cbd().ToString(), hisXpcDoc.__nb51a80b70327edd44be69cbd().ToString(), SourceWfDetails, targetRequest, SrcWfName, ref srcAssoXmlDoc, ref nwAssoList);
+                RewriteSingleReferences(assoXpcDoc.GetObjectVersion().ToString(), hisXpcDoc.GetObjectVersion().ToString(), SourceWfDetails, targetRequest, SrcWfName, ref srcAssoXmlDoc, ref nwAssoList);
 
                 Stream _wfUploadStream = ToStream(srcAssoXmlDoc.OuterXml);
 
@@ -352,7 +352,7 @@ namespace App.Migration
                 {
                     // The upload call used depends on the version family of the list's site. SPV15
                     // sites use the overload without SInaxZ.
-                    if (ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                    if (ControlFlowList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
                     {
                         wfXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(_wfUploadStream, "", false, true);
                     }
@@ -372,7 +372,7 @@ namespace App.Migration
 
                 // The auxiliary file is handled only for SPV15 sources. Its return value is
                 // ignored, so a failure there does not stop the export record.
-                if (sourceRequest.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                if (sourceRequest.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
                 {
                     SaveAuxiliaryFile(ControlFlowList, sourceRequest, SourceWfDetails, SrcWfName);
                 }
@@ -380,7 +380,7 @@ namespace App.Migration
                 if (!skipExportRecord)
                 {
                     string assoXmlLoc1 = string.Concat(ItemLookup.__nd2c32921d11dcda04a1047d7(), Strings.bme(), SrcWfName, Strings.bme(), wfDocumentLocation);
-                    string srcAssoListXml = ItemLookup.__nfe4e4e4e8dcc487210b2c31b(srcAssoListXmlOLD, srcWfXml, srcHistListXml, assoXmlLoc1, wfXpcDoc.__nb51a80b70327edd44be69cbd().ToString());
+                    string srcAssoListXml = ItemLookup.__nfe4e4e4e8dcc487210b2c31b(srcAssoListXmlOLD, srcWfXml, srcHistListXml, assoXmlLoc1, wfXpcDoc.GetObjectVersion().ToString());
 
                     // The workflow is counted as exported even when no combined XML is produced.
                     exportedWfs.Add(SourceWfDetails);
@@ -433,7 +433,7 @@ namespace App.Migration
                     Stream wfConfigUploadStream = st(SourceWfDetails, SrcWfName, _xmlStream);
                     try
                     {
-                        if (ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                        if (ControlFlowList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
                         {
                             wfConfigXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(wfConfigUploadStream, "", false, true);
                         }
@@ -481,7 +481,7 @@ namespace App.Migration
             try
             {
                 // Families above SPV15 use the plain download call, with no size check.
-                if ((int)ControlFlowList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                if ((int)ControlFlowList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
                 {
                     strm = xpFile.__n0f3305955420f1db4e7d83b2();
                 }
@@ -516,7 +516,7 @@ namespace App.Migration
 
                 // Only the namespace URIs depend on the source version. The prefixes are the same
                 // in both branches, so the same XPath expressions work for either version.
-                if (ConnectionSettings.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                if (ConnectionSettings.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
                 {
                     nsmgr.AddNamespace(Strings.cjr(), Strings.cjw());
                     nsmgr.AddNamespace(Strings.cjt(), Strings.ckd());
@@ -540,8 +540,8 @@ namespace App.Migration
                 RewriteLookupAttributes(workflowNodes, taskList, targetRequest, Strings.ckt());
                 RewriteLookupAttributes(listNodes, taskList, targetRequest, Strings.cku());
 
-                if (ConnectionSettings.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
-                    (int)targetRequest.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                if (ConnectionSettings.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
+                    (int)targetRequest.GetObjectVersion().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
                 {
                     // Replacing InnerXml reparses the whole document, so nodes selected earlier no
                     // longer belong to it. The lookup rewrites above must therefore run before

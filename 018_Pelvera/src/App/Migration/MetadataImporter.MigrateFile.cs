@@ -47,11 +47,11 @@ namespace App.Migration
                         fileName = documentFile.RpBinZ();
                         sourceUrl = documentFile.__na125081a0ea7a5c88b26f709();
                         dw = Strings.cmb();
-                        eh = documentFile.__nb51a80b70327edd44be69cbd().ToString();
+                        eh = documentFile.GetObjectVersion().ToString();
                         // A minor part of zero marks a major version, for example 3.0. The flag
                         // feeds SInaxZ and the version-matching rules in the PrependOrAppend
                         // branch.
-                        isMajorVersion = documentFile.__nb51a80b70327edd44be69cbd().Minor == 0;
+                        isMajorVersion = documentFile.GetObjectVersion().Minor == 0;
                         SInaxZ = SiteSettings.__n1c5b1d8e326d96069b1abf1a() && (!SiteSettings.__ne8c9393ff2519c6b3e0ef511() || !FieldMappingSource.__ne8c9393ff2519c6b3e0ef511()) && isMajorVersion;
                         itemSize = ve(documentFile.__naca6d4e37debfe7d592652fd());
                         wPSmDZ = documentFile.__naca6d4e37debfe7d592652fd();
@@ -77,7 +77,7 @@ namespace App.Migration
                         // more attempt is made through the proxy protocol layer further down.
                         try
                         {
-                            if (FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2();
                             else if (useStream)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2(Strings.ү(), Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Direct);
@@ -133,7 +133,7 @@ namespace App.Migration
                         {
                             // Unlike the document branch, a list item on SharePoint 2010 or later
                             // always takes the stream path, whatever its size.
-                            if (useStream || FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (useStream || FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = listItem.__n0f3305955420f1db4e7d83b2();
                             else
                                 response = listItem.wIdKN();
@@ -187,7 +187,7 @@ namespace App.Migration
                 if (targetFile.__ncaf97de34d89f8a7e0b0c006() && ExportConfig.FileOptions.Option == Pelvera.XPlica.Exporting.Model.FileOptions.ExistingFileSettingsOptions.NewVersions && !newVersionAccepted)
                 {
                     bool isNewerVersion = false;
-                    targetFile.__nb51a80b70327edd44be69cbd().ToString();
+                    targetFile.GetObjectVersion().ToString();
                     try
                     {
                         System.Version versionNumber = System.Version.Parse(eh);
@@ -262,7 +262,7 @@ namespace App.Migration
                 {
                     bool isNewerVersion = false;
                     // The result of this call is discarded.
-                    targetFile.__nb51a80b70327edd44be69cbd().ToString();
+                    targetFile.GetObjectVersion().ToString();
                     if (ExportConfig.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion)
                     {
                         try
@@ -463,8 +463,8 @@ namespace App.Migration
                     // and k5DmO is set.
                     if (k5DmO && ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
-                        && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
-                        && targetFile.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && targetFile.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
                         && (object)documentFile.__n0e1977c003de40bf4804af25() != null && (object)targetFile.__n0e1977c003de40bf4804af25() != null
                         && jv != null && !jv.ContainsKey(targetFile.__n0e1977c003de40bf4804af25()))
                     {
@@ -630,14 +630,14 @@ namespace App.Migration
                     }
 
                     if (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
+                        && FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
                         MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.__n35486bd99d56c30be7b46863(), targetFile.__na125081a0ea7a5c88b26f709(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
 
 
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         // A pending operation built while this item ran is queued once and kc is
                         // cleared. Every queued operation is then reported again through oJu9V.
@@ -691,7 +691,7 @@ namespace App.Migration
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         PendingOperation pendingOperation =
                             new PendingOperation(ea, objectName, targetName, eh, defaultApprovalState, eg, kc,

@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting {
 
                         if (version == null)
                         {
-                            versionFolder = to.wJ3qdZ(sourceFileInstance, sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            versionFolder = to.wJ3qdZ(sourceFileInstance, sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
@@ -236,7 +236,7 @@ namespace Pelvera.SPListX.Exporting {
 
                         if (fileVersion == null)
                         {
-                            result = result.Replace("$CurrentVersion", sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            result = result.Replace("$CurrentVersion", sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
@@ -384,7 +384,7 @@ namespace Pelvera.SPListX.Exporting {
                         {
                             // In version-folder mode, result holds the folder name relative to the
                             // package, not a file system path.
-                            result = this.owner.wJ3qdZ(sourceFileInstance, sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            result = this.owner.wJ3qdZ(sourceFileInstance, sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
@@ -862,7 +862,7 @@ namespace Pelvera.SPListX.Exporting {
 
                         if (fileVersion == null)
                         {
-                            tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                            tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceFileInstance.GetObjectVersion().ToString());
                         }
                         else
                         {
@@ -1040,7 +1040,7 @@ namespace Pelvera.SPListX.Exporting {
                         tagToReplace = tagToReplace.Replace("$CreatedDate", sourceAttachmentInstance.__n0fc594b1c5bd7c30c6eac959().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$ModifiedDate", sourceAttachmentInstance.__nd0fc033fe0615cbd05cb88c8().ToString(bg.aby()));
                         tagToReplace = tagToReplace.Replace("$FileReferenceName", Path.GetFileNameWithoutExtension(fileName));
-                        tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceAttachmentInstance.__nb51a80b70327edd44be69cbd().ToString());
+                        tagToReplace = tagToReplace.Replace("$CurrentVersion", sourceAttachmentInstance.GetObjectVersion().ToString());
 
                         string FinaleNameCheck = string.Empty;
                         if (tagToReplace.Contains("$ExportedRevId"))

@@ -400,7 +400,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     // latestHandled is set only when the filter passes. A file
                                     // that fails it can still be marked skipped below.
-                                    if (ql(-1, file.__nb51a80b70327edd44be69cbd(), file.__nd0fc033fe0615cbd05cb88c8()))
+                                    if (ql(-1, file.GetObjectVersion(), file.__nd0fc033fe0615cbd05cb88c8()))
                                     {
                                         latestHandled = true;
 
@@ -488,7 +488,7 @@ namespace Pelvera.SPListX.Exporting
                                                 // point, which depends on what the writers set.
                                                 if (ResultNumber == 1)
                                                 {
-                                                    po(file.__na125081a0ea7a5c88b26f709(), la, kb, file.__nb51a80b70327edd44be69cbd().ToString());
+                                                    po(file.__na125081a0ea7a5c88b26f709(), la, kb, file.GetObjectVersion().ToString());
                                                 }
 
 
@@ -717,7 +717,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // Version metadata is only written when the server version code is 1 or
                         // above.
-                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
+                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= 1)
                         {
                             
                             // Versions are skipped for LatestVersion and for list template code
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // When no version history is walked, only SP2013 sources write a
                                 // row here.
-                                if ( item.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
+                                if ( item.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
                                 {
                                    rb();
                                  pq(LoggedObjectPath, ku, 1, 1, 0, 0);   
@@ -836,7 +836,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                             hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                            ql(-1, item.__nb51a80b70327edd44be69cbd(), item.__nd0fc033fe0615cbd05cb88c8())) 
+                            ql(-1, item.GetObjectVersion(), item.__nd0fc033fe0615cbd05cb88c8())) 
                         {
 
                                 isSkipped = false;
@@ -915,7 +915,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
 
-                                po(item.__na125081a0ea7a5c88b26f709(), la, kb, item.__nb51a80b70327edd44be69cbd().ToString());
+                                po(item.__na125081a0ea7a5c88b26f709(), la, kb, item.GetObjectVersion().ToString());
 
 
                                 lr += 1;
@@ -1135,7 +1135,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 if (isWritten)
                                 {
-                                    if ((int)currentList.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
+                                    if ((int)currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede()>1)
                                     {
                                         lc = jc.ToString();
 

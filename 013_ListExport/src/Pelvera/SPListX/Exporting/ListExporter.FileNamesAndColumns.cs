@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
 					// the version's own value otherwise.
 					if (version == null)
 					{
-						configOutFname = configOutFname.Replace(be.aho(), item.__nb51a80b70327edd44be69cbd().ToString());
+						configOutFname = configOutFname.Replace(be.aho(), item.GetObjectVersion().ToString());
 					}
 					else
 					{

@@ -228,7 +228,7 @@ namespace Pelvera.SPListX.Exporting
                 // This branch depends on the integer value of the version-like property of the
                 // source. At 2 or above, queries built without a view, or merged with one, carry
                 // the bg.abh() prefix. Below 2, no prefix is ever added.
-                if ((int)ppyWz.__nb51a80b70327edd44be69cbd()
+                if ((int)ppyWz.GetObjectVersion()
                         .__n1c94c7bc37d47bde89cffede()
                     >= 2)
                 {
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
                         // that is parsed with the invariant culture.
                         if (
                             (int)currentList.GetWeb()
-                                  .__nb51a80b70327edd44be69cbd()
+                                  .GetObjectVersion()
                                   .__n1c94c7bc37d47bde89cffede()
                             < 2
                         )

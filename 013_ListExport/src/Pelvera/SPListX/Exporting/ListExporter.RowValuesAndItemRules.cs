@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
                         pXiaR(item);
                         // Built-in properties go in before the field values, so that a field whose
                         // internal name matches a built-in column overwrites it.
-                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, item.__nb51a80b70327edd44be69cbd().ToString());
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, item.GetObjectVersion().ToString());
                         string error = string.Empty;
                         ns(item);
                         if (qFzLeZ != null && !String.IsNullOrEmpty(hg))
@@ -650,7 +650,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         pXiaR(file);
                         string error = string.Empty;
-                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.__nb51a80b70327edd44be69cbd().ToString());
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.GetObjectVersion().ToString());
                         FillRuleRow(file);
                         var result = nt(out error, hg, hj);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.ItemRuleSettings.ExportIfRuleSatisfied)

@@ -193,7 +193,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             if (!this.ppyWz.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
                             {
-                                this.ee = string.Concat(b.ar.ago(), this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString(), b.ar.agp());
+                                this.ee = string.Concat(b.ar.ago(), this.ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString(), b.ar.agp());
                             }
 
                         }
@@ -770,7 +770,7 @@ namespace Pelvera.SPListX.Exporting
                             || (this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificVersions
                                         || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificDateVersions
                                             || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.MajorVersions)
-                                                && lc(-1, t_ItemSPListX.__nb51a80b70327edd44be69cbd(), t_ItemSPListX.__nd0fc033fe0615cbd05cb88c8()))
+                                                && lc(-1, t_ItemSPListX.GetObjectVersion(), t_ItemSPListX.__nd0fc033fe0615cbd05cb88c8()))
                         {
                             try
                             {
@@ -784,7 +784,7 @@ namespace Pelvera.SPListX.Exporting
 
                                     if (this.fz.Metadata.CreateMetadataFile)
                                     {
-                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_ItemSPListX.__nb51a80b70327edd44be69cbd().ToString());
+                                        versionFolderName = wJ3qdZ(t_ItemSPListX, t_ItemSPListX.GetObjectVersion().ToString());
                                         String latestFilePath;
                                         String latestExportFolder = string.Empty;
                                         if (this.fz.FileOptions.CreateLatestVersionFolder && !this.fz.FileOptions.VersionFileOption)

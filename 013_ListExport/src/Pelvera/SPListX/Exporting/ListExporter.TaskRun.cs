@@ -866,7 +866,7 @@ namespace Pelvera.SPListX.Exporting
                             if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
                             {
                                 ee = b.ar.ago() +
-                                    ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString()
+                                    ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString()
                                     + b.ar.agp();
                             }
                         }

@@ -83,7 +83,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 {
                                     // Runs even after a failure, so cr always holds the item's
                                     // final status.
-                                    cr = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                                    cr = listItem.GetObjectVersion().ToString();
                                 }
                             }
                         }
@@ -225,7 +225,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // Unlike kx, the status reset happens in finally, so it also
                                     // runs after a failed write.
                                     listItem.ResetStatus();
-                                    cr = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                                    cr = listItem.GetObjectVersion().ToString();
                                 }
                             }
                         }
@@ -427,7 +427,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 succeeded = file.SaveMetadata();
 
-                itemStatus = file.__nb51a80b70327edd44be69cbd().ToString();
+                itemStatus = file.GetObjectVersion().ToString();
                 itemVersion = file.__naca6d4e37debfe7d592652fd().ToString();
             }
             catch (System.Exception ex)
@@ -492,7 +492,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 ci = s8MOg.p.afa();
                 ck = listItem.__na125081a0ea7a5c88b26f709();
 
-                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
+                if (dv.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
                 {
                     updateDetails = lj(listItem);
                     // The remote write is used only when there is something to send: _versionSuppressRequired,
@@ -573,7 +573,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
 
                     listItem.ResetStatus();
-                    itemStatus = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                    itemStatus = listItem.GetObjectVersion().ToString();
 
                     // A failing lm check is only added as a warning message; it does not mark the
                     // write as failed.
@@ -592,7 +592,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 listItem.ResetStatus();
 
-                itemStatus = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                itemStatus = listItem.GetObjectVersion().ToString();
             }
             catch (System.Exception ex)
             {
@@ -665,7 +665,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // The result of lm is ignored here, unlike in ky.
                 lm(listItem);
 
-                itemStatus = listItem.__nb51a80b70327edd44be69cbd().ToString();
+                itemStatus = listItem.GetObjectVersion().ToString();
             }
             catch (System.Exception ex)
             {
@@ -1009,7 +1009,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 value = value.Trim();
                                 System.DateTime date = System.Convert.ToDateTime(value);
-                                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
+                                if (dv.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
                                     && !string.Equals(field.GetDisplayName(), s8MOg.p.yv(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     // Shifts the date back by dv.b3xyB() minutes; for example, if
@@ -1024,7 +1024,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 System.DateTime date = System.Convert.ToDateTime(value);
                                 // Values without the marker are shifted only for SharePoint11
                                 // targets.
-                                if (dv.GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
+                                if (dv.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
                                 {
                                     date = date.AddMinutes((double)(-(dv.b3xyB())));
                                 }

@@ -71,7 +71,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             // Earlier versions are walked only when the setting is not
                             // LatestVersion and the value read from s_list through this chain is
                             // at least 1.
-                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.GetList().GetWeb().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1) {
+                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= 1) {
                                 using (r61hVZ.pFFjOZ versions = s_list.SLiTX()) {
                                     // Worked example for LastNVersions: with 10 versions and
                                     // VersionNRange 3, startindex becomes 10 - 3 + 1 = 8. The loop
@@ -152,11 +152,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             sIsMajorVersion = false;
                             sIsCurrentVersion = false;
                             is_error = false;
-                            sVersion = s_list.__nb51a80b70327edd44be69cbd().ToString();
+                            sVersion = s_list.GetObjectVersion().ToString();
                             // The current version is always copied for LatestVersion,
                             // PreviousVersions and LastNVersions. For any other version type it is
                             // copied only when haspreviousversion, given the index -1, accepts it.
-                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LastNVersions || haspreviousversion(-1, s_list.__nb51a80b70327edd44be69cbd(), s_list.__nd0fc033fe0615cbd05cb88c8())) {
+                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LastNVersions || haspreviousversion(-1, s_list.GetObjectVersion(), s_list.__nd0fc033fe0615cbd05cb88c8())) {
                                 try {
                                     if (CanProceed && !forcesuspendreqqueted) {
                                         processedprogress += currentimportingitemid;
@@ -681,8 +681,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         item_Name = spfile.RpBinZ();
                         item_Path = spfile.__na125081a0ea7a5c88b26f709();
                         sItemType = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqwxbZ;
-                        sVersion = spfile.__nb51a80b70327edd44be69cbd().ToString();
-                        sIsMajorVersion = spfile.__nb51a80b70327edd44be69cbd().Minor == 0;
+                        sVersion = spfile.GetObjectVersion().ToString();
+                        sIsMajorVersion = spfile.GetObjectVersion().Minor == 0;
                         sVersionLevel = spfile.__n53024a1aa48d930a7d22293a();
                         sIsInSecondaryStorage = spfile.__n0fc594b1c5bd7c30c6eac959();
                         sModifiedTime = spfile.__nd0fc033fe0615cbd05cb88c8();
