@@ -218,8 +218,8 @@ namespace DocumentImport
                             // These lengths include the server-side root prefix, because the
                             // limits apply to the whole stored path and not just the
                             // library-relative part.
-                            string fullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetFilePath;
-                            string parentFullPath = ResultStream.GetWeb().__n35486bd99d56c30be7b46863() + Messages.Й() + targetUrl;
+                            string fullPath = ResultStream.GetWeb().GetObjectUrl() + Messages.Й() + targetFilePath;
+                            string parentFullPath = ResultStream.GetWeb().GetObjectUrl() + Messages.Й() + targetUrl;
                             string extension = string.Empty;
                             string baseName = targetFileName;
                             string shortName = targetFileName;

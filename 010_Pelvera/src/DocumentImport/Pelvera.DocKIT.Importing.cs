@@ -168,7 +168,7 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
+				this.webUrl = info.GetWeb().GetObjectUrl();
 				this._listGuid = info.GetList().GetObjectId();
 				this.index = absoluteIndex;
 				// Records CompletedSize when the request is built, before OnCollect can reset it
@@ -348,7 +348,7 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.webUrl = info.GetWeb().__n35486bd99d56c30be7b46863();
+				this.webUrl = info.GetWeb().GetObjectUrl();
 				this._listGuid = info.GetList().GetObjectId();
 				this.subItemIndex = index;
 				this.blockStartIndex = this.task.CompletedSize;

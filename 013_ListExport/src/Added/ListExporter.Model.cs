@@ -329,7 +329,7 @@ namespace ListExport
         }
 
         // ---- ListNode: a web ----
-        public static string __n35486bd99d56c30be7b46863(this ListNode node) { return node.Web.Url; }
+        public static string GetObjectUrl(this ListNode node) { return node.Web.Url; }
         public static string BYp5WZ(this ListNode node) { return node.Web.Title; }
         public static SPVersion GetObjectVersion(this ListNode node) { return node.Web.Version; }
 

@@ -315,7 +315,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText321(), new object[] { ex.Message, ExportEnvironment.GetWeb().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
+                Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText321(), new object[] { ex.Message, ExportEnvironment.GetWeb().GetObjectUrl(), parentfolderPath, destPath });
             }
             finally
             {
@@ -353,7 +353,7 @@ namespace ListExport
                 }
                 catch (Exception ex)
                 {
-                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText322(), new object[] { ex.Message, ExportEnvironment.GetWeb().__n35486bd99d56c30be7b46863(), parentfolderPath, destPath });
+                    Diagnostics.LogProvider.GetErrorLogWriter().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText322(), new object[] { ex.Message, ExportEnvironment.GetWeb().GetObjectUrl(), parentfolderPath, destPath });
                 }
 
                 #endregion

@@ -26,7 +26,7 @@ namespace ListExport
 
                 if (ExportSettings.FolderOptions.CreateRootFolder == true)
                 {
-                    strrootfolder = mp(strrootfolder, d.__n35486bd99d56c30be7b46863());
+                    strrootfolder = mp(strrootfolder, d.GetObjectUrl());
                 }
                 bool blnSuccessfulExport = false;
                 bool blnIFextend = false;
@@ -81,8 +81,8 @@ namespace ListExport
                     if (blnSuccessfulExport == true)
                     {
 
-                        dq = d.__n35486bd99d56c30be7b46863();
-                        LoggedObjectPath = d.__n35486bd99d56c30be7b46863();
+                        dq = d.GetObjectUrl();
+                        LoggedObjectPath = d.GetObjectUrl();
                         dr = strrootfolder;
                         ec = d.BYp5WZ(); ;
                         ResultNumber = 1;
@@ -397,7 +397,7 @@ namespace ListExport
                             // The relative path drops the web URL plus one separator character;
                             // for a web URL of 20 characters, the substring starts at index 21.
                             // When ObjectUrl is no longer than the web URL, the relative path is empty.
-                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
                         }
                         else
                         {
@@ -450,7 +450,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
 
                         }
                         else
@@ -781,7 +781,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
@@ -825,7 +825,7 @@ namespace ListExport
 
                         if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {

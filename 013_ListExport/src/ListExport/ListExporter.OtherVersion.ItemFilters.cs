@@ -306,7 +306,7 @@ namespace ListExport
             }
             catch (System.Exception ex)
             {
-                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azo(), ex.Message, ExportConfig.GetWeb().GetObjectUrl(), destConvertedUrl, target);
             }
             finally
             {
@@ -354,7 +354,7 @@ namespace ListExport
                 }
                 catch (System.Exception ex)
                 {
-                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.GetWeb().__n35486bd99d56c30be7b46863(), destConvertedUrl, target);
+                    Logging.ExportLogger.GetLogger().WriteToLog(a.ExportStrings.Я(), a.ExportStrings.azp(), ex.Message, ExportConfig.GetWeb().GetObjectUrl(), destConvertedUrl, target);
                 }
             }
             return true;
@@ -901,7 +901,7 @@ namespace ListExport
                 // with siteUrl.
                 if (searchClient.GetObjectVersion().__n1c94c7bc37d47bde89cffede() <= SPVersionFamily.SP_2010)
                 {
-                    rules.WebUrl = searchClient.__n35486bd99d56c30be7b46863();
+                    rules.WebUrl = searchClient.GetObjectUrl();
 
                     if (searchType == SearchServiceType.Query)
                     {

@@ -600,7 +600,7 @@ namespace ListExport
                     ParentItemId = lstProperty.GetList().BYp5WZ();
                     ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
                     WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    ItemUrl = lstProperty.__n35486bd99d56c30be7b46863();
+                    ItemUrl = lstProperty.GetObjectUrl();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                     ItemPath = lstProperty.wnHs5Z();
                     ItemDescription = lstProperty.__nfbb4381c5839b645d20d1643();
@@ -696,7 +696,7 @@ namespace ListExport
                     ParentItemId = lstProperty.GetList().BYp5WZ();
                     ListId = lstProperty.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
                     WebId = lstProperty.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    ItemUrl = lstProperty.__n35486bd99d56c30be7b46863();
+                    ItemUrl = lstProperty.GetObjectUrl();
                     RelativeUrl2 = lstProperty.__nd8854e557838932bfe799d76().RelativeUrl;
                     ItemPath = lstProperty.wnHs5Z();
                     ItemDescription = lstProperty.__nfbb4381c5839b645d20d1643();

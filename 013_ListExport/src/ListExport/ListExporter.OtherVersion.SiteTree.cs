@@ -66,8 +66,8 @@ namespace ListExport
                 {
                     // The folder name is the part of the site value after the last separator. If
                     // the separator is absent, LastIndexOf gives -1 and the whole value is used.
-                    string siteName = site.__n35486bd99d56c30be7b46863().Substring(
-                        site.__n35486bd99d56c30be7b46863().LastIndexOf(a.ExportStrings.ј()) + 1).Trim();
+                    string siteName = site.GetObjectUrl().Substring(
+                        site.GetObjectUrl().LastIndexOf(a.ExportStrings.ј()) + 1).Trim();
                     siteName = SanitizeFileName(siteName);
                     string siteFolder = System.IO.Path.Combine(qs, siteName);
                     if (!System.IO.Directory.Exists(siteFolder))
@@ -136,7 +136,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (!string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -154,7 +154,7 @@ namespace ListExport
                                         {
                                             continue;
                                         }
-                                        if (!string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -169,7 +169,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -184,7 +184,7 @@ namespace ListExport
                                     // an OR.
                                     if (!ruleMatched)
                                     {
-                                        if (string.Equals(site.__n35486bd99d56c30be7b46863().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(site.GetObjectUrl().Replace(site.__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -304,8 +304,8 @@ namespace ListExport
                     {
                         if (pathReady)
                         {
-                            hj = site.__n35486bd99d56c30be7b46863();
-                            ListRootUrl = site.__n35486bd99d56c30be7b46863();
+                            hj = site.GetObjectUrl();
+                            ListRootUrl = site.GetObjectUrl();
                             hk = exportPath;
                             hv = site.BYp5WZ();
                             ResultNumber = 1;
@@ -414,7 +414,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -429,7 +429,7 @@ namespace ListExport
                                         {
                                             continue;
                                         }
-                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (!string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -444,7 +444,7 @@ namespace ListExport
                                 {
                                     if (string.Equals(ruleOperator, a.ExportStrings.aga(), System.StringComparison.InvariantCultureIgnoreCase) || string.IsNullOrEmpty(ruleOperator))
                                     {
-                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }
@@ -456,7 +456,7 @@ namespace ListExport
                                     }
                                     if (!ruleMatched)
                                     {
-                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().__n35486bd99d56c30be7b46863().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.Equals(web.__na9c51d66dec2fd0f9b7d6684().GetObjectUrl().Replace(web.__na9c51d66dec2fd0f9b7d6684().__n1953fde343b39b9acb0f4be5(), "").Trim(), ruleValue, System.StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             ruleMatched = true;
                                         }

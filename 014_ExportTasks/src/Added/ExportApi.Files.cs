@@ -24,7 +24,7 @@ namespace ExportApi
         }
 
         /// <summary>The attachment's server-relative address.</summary>
-        public string __n35486bd99d56c30be7b46863() => Target.Url;
+        public string GetObjectUrl() => Target.Url;
 
         public string GetItemName() => Target.Name;
 

@@ -129,7 +129,7 @@ namespace ExportApi
 
         public Task<string> WebServerRelativeURL => Task.FromResult(Web.ServerRelativeUrl);
 
-        public string __n35486bd99d56c30be7b46863() => Web.Url;
+        public string GetObjectUrl() => Web.Url;
 
         public Guid GetObjectId() => Web.ID;
 

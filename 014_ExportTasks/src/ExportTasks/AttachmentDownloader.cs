@@ -75,9 +75,9 @@ namespace ExportTasks
             {
                 // Server-relative path of the attachment, reused by the masking rename and the
                 // fallback download.
-                string serverRelativePath = _Attachment.__n35486bd99d56c30be7b46863();
+                string serverRelativePath = _Attachment.GetObjectUrl();
                 string fileName = _Attachment.GetItemName();
-                string libraryPath = _ParentItem.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                string libraryPath = _ParentItem.GetList().GetWeb().GetObjectUrl();
                 string localFilePath = Path.Combine(_DestinationFolder, fileName);
                 bool isActionRequired = true;
 
@@ -434,7 +434,7 @@ namespace ExportTasks
             // caller's logs.
             if (TryDownloadFile(fileStream))
             {
-                DiagnosticLogger.GetActiveLogWriter().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), _Attachment.__n35486bd99d56c30be7b46863() });
+                DiagnosticLogger.GetActiveLogWriter().WriteLine(_SubTask.LogId, StringTable.DecodeAt23516Len36(), StringTable.DecodeAt27106Len60(), new string[] { StringTable.ReadText267(), _Attachment.GetObjectUrl() });
             }
             else
             {
@@ -468,8 +468,8 @@ namespace ExportTasks
             try
             {
                 string method = StringTable.н();
-                string siteUrl = _ParentItem.GetList().GetWeb().__n35486bd99d56c30be7b46863();
-                fileUrl = new Uri(new Uri(siteUrl), _Attachment.__n35486bd99d56c30be7b46863()).OriginalString;
+                string siteUrl = _ParentItem.GetList().GetWeb().GetObjectUrl();
+                fileUrl = new Uri(new Uri(siteUrl), _Attachment.GetObjectUrl()).OriginalString;
                 // Decoding before taking the substring means the relative path handed to the
                 // legacy call holds unescaped characters.
                 fileUrl = Uri.UnescapeDataString(fileUrl);

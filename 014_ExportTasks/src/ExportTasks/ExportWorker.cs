@@ -56,7 +56,7 @@ namespace ExportTasks
                     Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
                     Interlocked.Add(ref task.Session.ExpectedStatistics.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = currentVersion.GetVersionUrl();
-                    string webUrl = versionFile.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                    string webUrl = versionFile.GetList().GetWeb().GetObjectUrl();
                     string itemPath = await versionFile.GetServerRelativePath();
                     // Without an item path the version is marked failed and the method returns
                     // before the SQLite record, the action log and the statistics are written, so
@@ -550,7 +550,7 @@ namespace ExportTasks
             string itemPath = string.Empty;
             try
             {
-                webUrl = versionFile.GetList().GetWeb().__n35486bd99d56c30be7b46863();
+                webUrl = versionFile.GetList().GetWeb().GetObjectUrl();
                 itemPath = await versionFile.GetServerRelativePath();
                 string version = currentVersion.GetVersionLabel();
                 string relativeUrl = new Uri(new Uri(webUrl), itemPath).OriginalString.Substring(webUrl.Length).TrimStart(new char[1] { '/' });

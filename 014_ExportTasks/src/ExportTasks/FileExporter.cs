@@ -64,7 +64,7 @@ namespace ExportTasks
                     System.Threading.Interlocked.Increment(ref this.ListEngine.TransferTally.ErrorCount);
                 }
                 
-                System.Uri siteUri = new System.Uri(this.ExportedFile.GetList().GetWeb().__n35486bd99d56c30be7b46863());
+                System.Uri siteUri = new System.Uri(this.ExportedFile.GetList().GetWeb().GetObjectUrl());
                 string folderUrl = await this.ExportedFile.GetServerRelativePath();
                 this.SourceAddress = Converters.TextConverter.BuildKey(siteUri, folderUrl);
                 this.Author = ExportApi.ExportFile.ParseVersionLabel(this.ExportedFile.GetUIVersionString()).ToString();
@@ -122,7 +122,7 @@ namespace ExportTasks
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
                         // that escaped characters match the stored ObjectUrl value.
-                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.ExportedFile.GetList().GetWeb().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
+                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.ExportedFile.GetList().GetWeb().GetObjectUrl()), relativeWebUrl).AbsoluteUri);
                         // Only the one selected top-level folder passes. Any other folder is
                         // counted as skipped and is not exported.
                         if (this.Settings.CurrentItem.ObjectUrl != relativeWebUrl)

@@ -403,7 +403,7 @@ namespace ExportTasks
 			{
 				using (var lists = new Pelvera.SharePoint.Core.ListManagement.Lists(version))
 				{
-					lists.Url = string.Concat(session.GetList().GetWeb().__n35486bd99d56c30be7b46863(), StringTable.ReadText404());
+					lists.Url = string.Concat(session.GetList().GetWeb().GetObjectUrl(), StringTable.ReadText404());
 
 					#region "-- Get File Version From Server --"
 					if(session.GetList() != null)

@@ -170,7 +170,7 @@ namespace ExportTasks
                 this.statistics.Revision = 1;
                 // The list title is URL-decoded here. The action log entry stores the same context
                 // value without decoding.
-                this.statistics.ListTitle = HttpUtility.UrlDecode(this.context.__n35486bd99d56c30be7b46863());
+                this.statistics.ListTitle = HttpUtility.UrlDecode(this.context.GetObjectUrl());
                 this.statistics.ListDescription = StringTable.ReadTextAt3138Length46();
                 this.statistics.ExitCode = 0;
                 this.statistics.Category = StringTable.ReadTextAt1324Length8();
@@ -191,8 +191,8 @@ namespace ExportTasks
             {
                 ActionLogEntry exportingAction = new ActionLogEntry();
                 exportingAction.SourceIndex = 0;
-                exportingAction.ActionSourceAbsoluteURL = this.context.__n35486bd99d56c30be7b46863();
-                exportingAction.ActionSourceBaseURL = this.context.__n35486bd99d56c30be7b46863();
+                exportingAction.ActionSourceAbsoluteURL = this.context.GetObjectUrl();
+                exportingAction.ActionSourceBaseURL = this.context.GetObjectUrl();
                 exportingAction.ActionItemName = this.context.ReadTitle();
                 exportingAction.ActionDestination = this.peopleCopyDestination;
                 exportingAction.ActionFileVersion = StringTable.ReadText365();

@@ -33,7 +33,7 @@ namespace ExportTasks
 			try
 			{
 				string str = await currentList.GetServerRelativePath();
-				Uri baseUri = new Uri(currentList.GetWeb().__n35486bd99d56c30be7b46863());
+				Uri baseUri = new Uri(currentList.GetWeb().GetObjectUrl());
 				Uri uri = new Uri(baseUri, str);
 				// The decoded URL is the key for Rows.Find, so the encoded and decoded forms of
 				// one URL map to the same row.

@@ -317,7 +317,7 @@ Namespace PageDialogs
                     e.Cancel = True
                 Else
                     TaskSettings.DestinationSite.TargetLibraryUrl = CStr(SiteTree.SelectedNode.Tag)
-                    ConnectedUrl = ConnectedSite.__n35486bd99d56c30be7b46863()
+                    ConnectedUrl = ConnectedSite.GetObjectUrl()
                 End If
             End If
             MyBase.OnFormClosing(e)

@@ -313,7 +313,7 @@ Public Class DestinationSitePage
             ' This reads connectError and remoteSite right after StartTask, so it relies on the
             ' work having finished by the time StartTask returns.
             If Me.connectError = String.Empty Then
-                Me.UrlTextBox.Tag = Me.remoteSite.__n35486bd99d56c30be7b46863
+                Me.UrlTextBox.Tag = Me.remoteSite.GetObjectUrl
             Else
                 Me.UrlTextBox.Tag = ""
                 Me.ShowFieldError(Me.UrlTextBox, Me.connectError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -379,8 +379,8 @@ Public Class DestinationSitePage
                 Me.remoteSite = connection.ConnectToWeb(siteUrl, "")
                 ' The URL reported by the server replaces the stored URL. ConnectToSite also puts
                 ' this value in the Tag as the connected marker.
-                Me.settings.DestinationSite.URL = Me.remoteSite.__n35486bd99d56c30be7b46863
-                taskRunner.ShowStatusText(MessageText.bwi + remoteSite.__n35486bd99d56c30be7b46863 + MessageText.ekh)
+                Me.settings.DestinationSite.URL = Me.remoteSite.GetObjectUrl
+                taskRunner.ShowStatusText(MessageText.bwi + remoteSite.GetObjectUrl + MessageText.ekh)
                 ' Without PF7lmZ the object is resolved from the entered address; otherwise it is
                 ' resolved from the saved target library URL.
                 If String.IsNullOrEmpty(Me.settings.PF7lmZ) Then
@@ -399,7 +399,7 @@ Public Class DestinationSitePage
                 ' siteSupported is recomputed only when this value is nonzero. Otherwise the
                 ' previous value stays and is saved.
                 If Not Me.remoteSite.GetObjectVersion.__n1c94c7bc37d47bde89cffede = 0 Then
-                    Me.siteSupported = ListUpdaterEngine.__nc9da59e6f92725ceed51187c.CanConnect(remoteSite.__n35486bd99d56c30be7b46863, Me.connection)
+                    Me.siteSupported = ListUpdaterEngine.__nc9da59e6f92725ceed51187c.CanConnect(remoteSite.GetObjectUrl, Me.connection)
                     DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).IsSiteSupported = Me.siteSupported
                 End If
             ElseIf taskName = MessageText.bvn Then

@@ -414,7 +414,7 @@ namespace ListUpdaterEngine
                     {
                         // A separate client context is built for the folder's site, so the loads
                         // and the ExecuteQuery below go to that site.
-                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().__n35486bd99d56c30be7b46863());
+                        ClientContext folderClientContext = exportSource.GetWeb().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.GetWeb().GetObjectUrl());
                         string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
                         // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.
@@ -1045,7 +1045,7 @@ namespace ListUpdaterEngine
                         // set only in this branch.
                         if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
-                            jo = this.gr.GetWeb().__n35486bd99d56c30be7b46863();
+                            jo = this.gr.GetWeb().GetObjectUrl();
                             jp = this.gr.BYp5WZ();
                             jn = this.gr.GetObjectVersion().ToString();
                         }

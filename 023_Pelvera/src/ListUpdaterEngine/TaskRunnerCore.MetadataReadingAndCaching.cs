@@ -251,7 +251,7 @@ namespace ListUpdaterEngine
                     }
                     catch (System.Exception Ex)
                     {
-                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ή(), b.y.anq(), fileName, reader.__n35486bd99d56c30be7b46863(), Ex.Message);
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.ή(), b.y.anq(), fileName, reader.GetObjectUrl(), Ex.Message);
                         document.SetDefaultTaxonomyFetchCount(100);
                         bay = true;
                     }
@@ -264,12 +264,12 @@ namespace ListUpdaterEngine
                             gt.Dispose();
                             gt = null;
                         }
-                        gt = new b.rEaQf(reader.__n35486bd99d56c30be7b46863(), connection);
+                        gt = new b.rEaQf(reader.GetObjectUrl(), connection);
                     }
                     catch (System.Exception t)
                     {
                         gt = null;
-                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anr(), fileName, reader.__n35486bd99d56c30be7b46863(), t.Message);
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.anr(), fileName, reader.GetObjectUrl(), t.Message);
                     }
                     finally
                     {

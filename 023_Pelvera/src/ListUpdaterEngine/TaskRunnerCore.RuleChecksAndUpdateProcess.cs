@@ -840,7 +840,7 @@ namespace ListUpdaterEngine
                             // folder path.
                             if (string.Equals(gr.GetServerRelativePath(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                tmpFileDirectory = gk.Substring(gr.GetWeb().__n35486bd99d56c30be7b46863().Length);
+                                tmpFileDirectory = gk.Substring(gr.GetWeb().GetObjectUrl().Length);
                             }
                             else
                             {

@@ -618,7 +618,7 @@ namespace ListUpdaterEngine
                                 // This assumes the path starts with that prefix.
                                 if (string.Equals(gp.GetServerRelativePath(), "/", StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    folderUrl = gi.Substring(gp.GetWeb().__n35486bd99d56c30be7b46863().Length);
+                                    folderUrl = gi.Substring(gp.GetWeb().GetObjectUrl().Length);
                                 }
                                 else
                                 {

@@ -771,7 +771,7 @@ namespace ListUpdaterEngine
                         // instead of from item values.
                         if (sitem.Equals(fq.GetRootFolder()))
                         {
-                            he = fq.GetWeb().__n35486bd99d56c30be7b46863();
+                            he = fq.GetWeb().GetObjectUrl();
                             hf = fq.BYp5WZ();
                             hd = fq.GetObjectVersion().ToString();
                         }
@@ -877,7 +877,7 @@ namespace ListUpdaterEngine
                 if ((e != null) && (e.awe.Keys.Count > 0))
                 {
                     listWebService = new Pelvera.DocKIT.AllList.Updating.ListManagement.Lists();
-                    listWebService.Url = e.avz.GetWeb().__n35486bd99d56c30be7b46863() + u.vt();
+                    listWebService.Url = e.avz.GetWeb().GetObjectUrl() + u.vt();
                     listWebService.Credentials = cred;
 
                     xDoc = new System.Xml.XmlDocument();

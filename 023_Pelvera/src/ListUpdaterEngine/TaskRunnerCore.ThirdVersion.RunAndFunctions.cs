@@ -181,7 +181,7 @@ namespace ListUpdaterEngine
                             ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                u.ui(),
                                u.ҝ(),
-                               u.act(), listUrl, site.__n35486bd99d56c30be7b46863(), ex.Message);
+                               u.act(), listUrl, site.GetObjectUrl(), ex.Message);
                             // If the batch setting cannot be applied, the list falls back to 100
                             // and awk is forced to true, so processing can continue.
                             listObject.SetDefaultTaxonomyFetchCount(100);
@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
                                 fs = null;
                             }
 
-                            fs = new b.rEaQf(site.__n35486bd99d56c30be7b46863(), processor);
+                            fs = new b.rEaQf(site.GetObjectUrl(), processor);
 
                         }
                         catch (System.Exception ex)
@@ -208,7 +208,7 @@ namespace ListUpdaterEngine
                             ListUpdaterEngine.LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
                                  u.ui(),
                                  u.acu(),
-                                 listUrl, site.__n35486bd99d56c30be7b46863(), ex.Message);
+                                 listUrl, site.GetObjectUrl(), ex.Message);
 
                         }
                         finally

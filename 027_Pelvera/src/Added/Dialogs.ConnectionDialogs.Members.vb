@@ -70,7 +70,7 @@ Namespace ConnectionTypes
         End Sub
 
         ''' <summary>The web's URL.</summary>
-        Public Function __n35486bd99d56c30be7b46863() As String
+        Public Function GetObjectUrl() As String
             Return _web.Url
         End Function
 

@@ -300,7 +300,7 @@ Public Class PermissionsForm
                                 listItem = _StatusStrip.ConnectToWeb(TaskListRow(Strings2.cxh()).ToString(), "")
                                 ' Rows that do not resolve to an item are skipped.
                                 If listItem IsNot Nothing Then
-                                    Dim listContext As SiteContext = _AclReader.GetSiteContext(listItem.__n35486bd99d56c30be7b46863(), _SiteCredential)
+                                    Dim listContext As SiteContext = _AclReader.GetSiteContext(listItem.GetObjectUrl(), _SiteCredential)
                                     If _AssignListPermission Then
                                         ' This routes the list context back into this handler's
                                         ' dnc case (site permissions) or dnd case (extra

@@ -178,13 +178,13 @@ Partial Public Class SsoDashboardForm
                         ' Both the key and the stored connection URL become the URL the connection
                         ' returns, not the text typed by the user. If an exception occurs before
                         ' this point, siteUrl stays empty or keeps the typed text.
-                        siteUrl = isLoginPageErrorWSSSite.__n35486bd99d56c30be7b46863()
+                        siteUrl = isLoginPageErrorWSSSite.GetObjectUrl()
                         urlId = siteUrl
 
                         Try
                             ' A proxy is opened for this one query and closed in the Finally.
                             CreateSoapConnection()
-                            If WebSsoProxy.IsActive(isLoginPageErrorWSSSite.__n35486bd99d56c30be7b46863()) Then
+                            If WebSsoProxy.IsActive(isLoginPageErrorWSSSite.GetObjectUrl()) Then
                                 activityStatus = UiText.ggs()
                                 statusImage = My.Resources.CON_Active
                             Else

@@ -4,7 +4,7 @@
 Namespace Pelvera.SharePoint.Remoting
 
     Partial Public Class SPWeb
-        Public Function __n35486bd99d56c30be7b46863() As String
+        Public Function GetObjectUrl() As String
             Return Url
         End Function
 

@@ -370,7 +370,7 @@ Namespace RemoteSiteModel
             Me.web = web
         End Sub
 
-        Public Function __n35486bd99d56c30be7b46863() As String
+        Public Function GetObjectUrl() As String
             Return web.Url
         End Function
 

@@ -75,11 +75,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.chc(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     finally
                     {
@@ -140,11 +140,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cha(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     finally
                     {
@@ -201,11 +201,11 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
-                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.GetErrorLogWriter().WriteToLog(Strings.bhs(), Strings.cgy(), ex.Message, FieldMappingSource.GetWeb().GetObjectUrl(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     finally
                     {

@@ -315,7 +315,7 @@ namespace App.Migration
                             documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()] != null)
                             fieldValue = documentFile.__n90d944290d5a871ef9c998ce()[Strings.cgq()].ToString();
 
-                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().__n35486bd99d56c30be7b46863()))
+                        using (Microsoft.SharePoint.Client.ClientContext context = ClientContextFactory2.__n79c8caade6dd29ab138cc1e8(SiteSettings.GetWeb().GetObjectUrl()))
                         {
                             Microsoft.SharePoint.Client.List list = context.Web.Lists.GetById(SiteSettings.GetObjectId());
                             context.Load(list);
@@ -328,11 +328,11 @@ namespace App.Migration
                             Microsoft.SharePoint.Client.File file = null;
                             if (!targetFile.__ncaf97de34d89f8a7e0b0c006())
                             {
-                                file = list.RootFolder.Files.AddTemplateFile(targetFile.__n35486bd99d56c30be7b46863(), Microsoft.SharePoint.Client.TemplateFileType.WikiPage);
+                                file = list.RootFolder.Files.AddTemplateFile(targetFile.GetObjectUrl(), Microsoft.SharePoint.Client.TemplateFileType.WikiPage);
                                 created = true;
                             }
                             else
-                                file = context.Web.GetFileByServerRelativeUrl(targetFile.__n35486bd99d56c30be7b46863());
+                                file = context.Web.GetFileByServerRelativeUrl(targetFile.GetObjectUrl());
                             // AddTemplateFile is queued and runs only at this ExecuteQuery. An
                             // existing URL would make it throw here, which is why the existence
                             // check above chooses between create and fetch.
@@ -549,8 +549,8 @@ namespace App.Migration
                                             System.Linq.Enumerable.Cast<MigrationGroup>(Dji7UZ);
                                         System.Collections.Generic.IEnumerable<MigrationGroup> siteMatches =
                                             System.Linq.Enumerable.Where<MigrationGroup>(siteGroups,
-                                                group => string.Equals(group.dwk, FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
-                                                    && string.Equals(group.dwl, SiteSettings.GetWeb().__n35486bd99d56c30be7b46863(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                group => string.Equals(group.dwk, FieldMappingSource.GetWeb().GetObjectUrl(), System.StringComparison.InvariantCultureIgnoreCase)
+                                                    && string.Equals(group.dwl, SiteSettings.GetWeb().GetObjectUrl(), System.StringComparison.InvariantCultureIgnoreCase)
                                             );
                                         if (System.Linq.Enumerable.Count<MigrationGroup>(siteMatches) == 0)
                                         {
@@ -558,8 +558,8 @@ namespace App.Migration
                                             siteGroup.dwm = FieldMappingSource.GetWeb();
                                             siteGroup.sk8iJZ = SiteSettings.GetWeb();
 
-                                            siteGroup.dwk = FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863();
-                                            siteGroup.dwl = SiteSettings.GetWeb().__n35486bd99d56c30be7b46863();
+                                            siteGroup.dwk = FieldMappingSource.GetWeb().GetObjectUrl();
+                                            siteGroup.dwl = SiteSettings.GetWeb().GetObjectUrl();
                                             Dji7UZ.Add(siteGroup);
                                         }
                                     }
@@ -579,7 +579,7 @@ namespace App.Migration
                                     System.String localPath =
                                         string.Empty;
                                     System.Uri siteUri =
-                                        new System.Uri(FieldMappingSource.GetWeb().__n35486bd99d56c30be7b46863());
+                                        new System.Uri(FieldMappingSource.GetWeb().GetObjectUrl());
                                     localPath = siteUri.LocalPath;
 
                                     // A root site has an empty local path, so the Strings.bme
@@ -631,7 +631,7 @@ namespace App.Migration
 
                     if (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
                         && FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
-                        MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.__n35486bd99d56c30be7b46863(), targetFile.__na125081a0ea7a5c88b26f709(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
+                        MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.GetObjectUrl(), targetFile.__na125081a0ea7a5c88b26f709(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
 
 
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty

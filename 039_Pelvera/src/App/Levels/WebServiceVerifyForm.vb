@@ -55,7 +55,7 @@ Partial Public Class WebServiceVerifyForm
                     Try
                         ' Errors from the existence check are kept for display but not logged,
                         ' unlike the outer catches.
-                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(ey.__n35486bd99d56c30be7b46863(), ev, ey.GetObjectVersion())
+                        isServiceValid = SPFeatureVerifier.VerifyXPlicaServicesExistence(ey.GetObjectUrl(), ev, ey.GetObjectVersion())
                     Catch exception As Exception
                         isServiceValid = False
                         error_message = exception.Message

@@ -760,7 +760,7 @@ namespace Pelvera.SPListX.Exporting
 
                         ossQuery.__n832193442f143bd7f73e0a90(qurey);
 
-                        ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.__n35486bd99d56c30be7b46863(),
+                        ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.GetObjectUrl(),
                                                                  ossQuery, searchService.__ne4e49f9f48beede450bd055a());
                         sapWrapper.SendRequest(RequestType.Search, requestHandler, false);
                         // totalRows and the page count come from the query after the request
@@ -805,7 +805,7 @@ namespace Pelvera.SPListX.Exporting
                             // after each term.
                             fastQuery.__n832193442f143bd7f73e0a90(qurey.Trim());
 
-                            ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.__n35486bd99d56c30be7b46863(),
+                            ExportWizard.SearchRequestHandler requestHandler = new ExportWizard.SearchRequestHandler(this, siteConnection.GetObjectUrl(),
                                                                      fastQuery, searchService.__ne4e49f9f48beede450bd055a());
                             sapWrapper.SendRequest(RequestType.Search, requestHandler, false);
                             totalRows = System.Convert.ToInt32(fastQuery.__nf39aa3e85a3b7f8f08a00fcd());

@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
-                        bg.aen(), bg.aph(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                        bg.aen(), bg.aph(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), listUrl, folderPath });
                 }
             }
             finally
@@ -295,7 +295,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(
-                        bg.aen(), bg.api(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                        bg.aen(), bg.api(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), listUrl, folderPath });
 
                 }
             }

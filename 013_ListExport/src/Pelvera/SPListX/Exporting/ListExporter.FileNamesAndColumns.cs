@@ -339,7 +339,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						streamVersionExport = (RemoteSiteModel.__n756cad307ad31af100b55407)version;
 						isVersionItem = true;
-						fileURL = streamVersionExport.__n35486bd99d56c30be7b46863();
+						fileURL = streamVersionExport.GetObjectUrl();
 						dq = fileName;
 						dz = streamVersionExport.GetObjectId().ToString();
 						ge = mq(streamVersionExport.__naca6d4e37debfe7d592652fd());

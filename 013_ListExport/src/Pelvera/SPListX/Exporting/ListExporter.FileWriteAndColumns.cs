@@ -62,7 +62,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         versionItem = (RemoteSiteModel.__n756cad307ad31af100b55407)sourceFile;
                         isVersion = true;
-                        sourceUrl = versionItem.__n35486bd99d56c30be7b46863();
+                        sourceUrl = versionItem.GetObjectUrl();
                         dz = targetPath;
                         ei = versionItem.GetObjectId().ToString();
                         gr = jq(versionItem.__naca6d4e37debfe7d592652fd());

@@ -554,7 +554,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, string.Empty);
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, string.Empty);
                         hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apl(), ex.Message);
@@ -596,12 +596,12 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     try {
                         try {
-                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
                             hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
-                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                         }
                     } finally {
                         rootItemRequest = null;
@@ -646,12 +646,12 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath, currentList.GetObjectId(), list, progressShare, location.g1ReX());
                         hv.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                     } catch (System.Exception ex) {
-                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.GetWeb().GetObjectUrl(), folderUrl, folderPath});
                     }
                 } finally {
                     folderRequest = null;

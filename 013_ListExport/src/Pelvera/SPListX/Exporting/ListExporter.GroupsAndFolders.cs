@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    itemRequest = new ListExporter.j(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
+                                    itemRequest = new ListExporter.j(this, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
                                     fy.SendRequest(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
@@ -646,16 +646,16 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
+                                    alternateItemRequest = new ListExporter.n(this, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level);
                                     fy.SendRequest(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
-                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                                 }
                             }
                             finally
@@ -691,16 +691,16 @@ namespace Pelvera.SPListX.Exporting
                         {
                             try
                             {
-                                folderRequest = new ListExporter.k(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level, status.g1ReX());
+                                folderRequest = new ListExporter.k(this, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath, currentList.GetObjectId(), listItem, level, status.g1ReX());
                                 fy.SendRequest(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
-                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                             }
                         }
                         finally
@@ -716,7 +716,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                 }
             }
             finally
@@ -733,7 +733,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.GetWeb().GetObjectUrl(), sourceUrl, targetPath });
                 }
             }
             return true;

@@ -780,7 +780,7 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.PermissionOptions.ExportSitePermissions)
                     {
                         {
-                            MetadataFileWriter.SetValue(ic, list.GetWeb().__n35486bd99d56c30be7b46863().ToString());
+                            MetadataFileWriter.SetValue(ic, list.GetWeb().GetObjectUrl().ToString());
                             MetadataFileWriter.SetValue(ie, ia);
                             MetadataFileWriter.SetValue(id, qa(true, false, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)

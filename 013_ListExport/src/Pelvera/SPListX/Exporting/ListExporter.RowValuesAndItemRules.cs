@@ -1050,7 +1050,7 @@ namespace Pelvera.SPListX.Exporting
                     gy = item.GetList().BYp5WZ();
                     listTemplateId = item.GetList().__nc70b9b68fafe49b265fd7b7b().ToString();
                     listBaseType = item.GetList().__n44743630dc4ac83e8f128480().ToString();
-                    hOgfZZ = item.__n35486bd99d56c30be7b46863();
+                    hOgfZZ = item.GetObjectUrl();
                     oAwdGZ = item.__nd8854e557838932bfe799d76().RelativeUrl;
                     BP2AZ = item.wnHs5Z();
                     PjDBl = item.__nfbb4381c5839b645d20d1643();

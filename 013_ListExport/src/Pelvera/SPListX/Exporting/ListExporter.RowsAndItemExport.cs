@@ -229,7 +229,7 @@ namespace Pelvera.SPListX.Exporting
            {
                if (this.fz.PermissionOptions.ExportSitePermissions)
                {
-                   this.MetadataFileWriter.SetValue(this.ge, p_list.GetWeb().__n35486bd99d56c30be7b46863().ToString());
+                   this.MetadataFileWriter.SetValue(this.ge, p_list.GetWeb().GetObjectUrl().ToString());
                    this.MetadataFileWriter.SetValue(this.gg, this.gc);
                    this.MetadataFileWriter.SetValue(this.gf, this.kv(true, false, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)

@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                itemsRequest = new ListCollector<t>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                itemsRequest = new ListCollector<t>(this, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory,
                                     currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                userItemsRequest = new ListCollector<p>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                userItemsRequest = new ListCollector<p>(this, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory,
                                     currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
@@ -708,11 +708,11 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
-                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                             }
                             finally
                             {
@@ -775,17 +775,17 @@ namespace Pelvera.SPListX.Exporting
                         }
                         try
                         {
-                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory,
                                 currentList.GetObjectId(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
                             hb.SendRequest(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {
-                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                         }
                         finally
                         {
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                 }
             }
             finally
@@ -826,7 +826,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    LogAccess.ErrorLogAccess.GetErrorLogWriter().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.GetWeb().GetObjectUrl(), listRootFolderPath, saveDirectory });
                 }
             }
 

@@ -481,7 +481,7 @@ namespace Pelvera.SPListX.Exporting
                 // line throws into the catch below.
                 if (jw.GetObjectVersion().__n1c94c7bc37d47bde89cffede() <= SPVersionFamily.SP2010)
                 {
-                    rule.WebUrl = jw.__n35486bd99d56c30be7b46863();
+                    rule.WebUrl = jw.GetObjectUrl();
                     if (serviceType == SearchServiceType.FAST)
                     {
                         this.ib.Append(DestinationTrees.UFHjgZ.__n03907e2e682faa1a98fe681b(

@@ -174,7 +174,7 @@ namespace Pelvera.SPListX.Exporting
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
                         ObjectUrl = web.__na125081a0ea7a5c88b26f709();
                         if (nv(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -475,7 +475,7 @@ namespace Pelvera.SPListX.Exporting
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         if (nv(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {

@@ -115,7 +115,7 @@ namespace Pelvera.SPListX.Exporting
                             // character after it. With a prefix of length 20, the relative path
                             // starts at index 21. When ObjectUrl is no longer than the prefix, the
                             // relative path is empty.
-                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1)),
+                            sHOnLZ(ObjectUrl.Substring(Math.Min(ObjectUrl.Length, currentList.GetWeb().GetObjectUrl().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
@@ -151,7 +151,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (lo(currentList))
                         {
-                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1),
+                            sHOnLZ(ObjectUrl.Substring(currentList.GetWeb().GetObjectUrl().Length + 1),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }

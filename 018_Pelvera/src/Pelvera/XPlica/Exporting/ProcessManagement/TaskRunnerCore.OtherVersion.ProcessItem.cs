@@ -481,9 +481,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             string sQuery = string.Empty;
             try {
                 if (sMigrationSettings.ItemOptions.SpecificReferenceOption == Pelvera.XPlica.Exporting.Model.SpecificReferenceOption.ThisSite) {
-                    if (string.Equals(sSourceList.GetWeb().__n35486bd99d56c30be7b46863(), sMigrationSettings.ItemOptions.siteUrl)) {
+                    if (string.Equals(sSourceList.GetWeb().GetObjectUrl(), sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
-                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.GetWeb().__n35486bd99d56c30be7b46863().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
+                    } else if (sMigrationSettings.ItemOptions.ApplyToSubSites && sSourceList.GetWeb().GetObjectUrl().StartsWith(sMigrationSettings.ItemOptions.siteUrl)) {
                         sSourceColumnName = sMigrationSettings.ItemOptions.ReferenceColumn;
                     } else {
                         sReferenceMessage = __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqweaZ;
@@ -793,12 +793,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             try {
                 spfilead = sTargetList.r0cFN(s_designated_path, nonascii_char_path);
                 if (sTargetList.__n7fdda53cd8d6e63ad811fd09()) {
-                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().__n35486bd99d56c30be7b46863(), spfilead.__na125081a0ea7a5c88b26f709());
+                    ssite_url = sRoutingService.GetFinalRoutingDestinationFolderUrl(sTargetList.GetWeb().GetObjectUrl(), spfilead.__na125081a0ea7a5c88b26f709());
                     if (!string.IsNullOrEmpty(ssite_url)) {
                         // The site URL plus one character is cut off to make the folder relative.
                         // Example: with a 20-character site URL, the relative part starts at index
                         // 21. This assumes the routed URL starts with the site URL.
-                        srelative_url = ssite_url.Substring(sTargetList.GetWeb().__n35486bd99d56c30be7b46863().Length + 1);
+                        srelative_url = ssite_url.Substring(sTargetList.GetWeb().GetObjectUrl().Length + 1);
                         dest_path = srelative_url + __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqqwFz + s_designated_path;
                     }
                 }
