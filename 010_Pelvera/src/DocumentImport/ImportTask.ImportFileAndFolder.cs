@@ -186,7 +186,7 @@ namespace DocumentImport
                                     // On SP2010 with dor set, the content type is applied through
                                     // xw and the folder is then updated; success reflects only the
                                     // final SaveMetadata call.
-                                    if (xw != null && xw.dor && QuotaController.GetObjectVersion().__n1c94c7bc37d47bde89cffede()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
+                                    if (xw != null && xw.dor && QuotaController.GetObjectVersion().GetServerFamily()==Pelvera.SharePoint.Remoting.SPVersionFamily.SP2010) {
                                         success = xw.avc(targetSource.__nd8854e557838932bfe799d76().RelativeUrl,contentType.Id,targetSource.RpBinZ(),true);
                                         success = targetSource.SaveMetadata();
                                     }
@@ -401,7 +401,7 @@ namespace DocumentImport
                         }
                         // Permissions are mapped from NTFS only on server versions above 1. A
                         // retry skips it so permissions are not applied twice.
-                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 1) {
+                        if (DEYUb==Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping && (int)targetSource.GetWeb().GetObjectVersion().GetServerFamily() > 1) {
                             if (wa) {
                                 if (!isRetry) {
                                     if(e.dnn){
@@ -422,7 +422,7 @@ namespace DocumentImport
                         // Content approval is applied for the two named task types, on SharePoint
                         // Online, or whenever folder approval is set to something other than
                         // DoNotChange.
-                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
+                        if (TaskType == Resources.Messages.bfo() || TaskType == Resources.Messages.bfw() || ResultStream.GetWeb().GetObjectVersion().GetServerFamily()== Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline || (xl!=null&&xl.MetadataSettings.FolderContentApprovalStatus!= Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.DoNotChange)) {
                             adc(parentSet, targetSource, outcome.dmv);
                         }
                     }

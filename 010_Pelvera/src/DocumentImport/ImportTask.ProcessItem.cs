@@ -460,7 +460,7 @@ namespace DocumentImport
                                         // When the value reported by this remote object is above
                                         // 2, the folder inherits dni from the request. At 2 or
                                         // below, dni is always set to true.
-                                        if ((int)folderSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 2)
+                                        if ((int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                         {
                                             folderRequest.dni = request.dnu;
                                         }
@@ -666,7 +666,7 @@ namespace DocumentImport
                                                     // under a bqf-prefixed target still go inside the
                                                     // new folder. In that case inheritFlag is cleared,
                                                     // so subfolders get dnu = false.
-                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 2)
+                                                    if (folderSource.__n1fd7df15d30aa2581820c364().Id.StartsWith(Messages.bqf(), System.StringComparison.InvariantCultureIgnoreCase) && (int)folderSource.GetWeb().GetObjectVersion().GetServerFamily() > 2)
                                                     {
                                                         subTargetUrl = folderSource.RelativeUrl;
                                                         inheritFlag = false;

@@ -183,7 +183,7 @@ namespace DocumentImport
 				// The query text depends on the server's version family. SPVO365 servers get the
 				// same query here and in FolderDownloadRequest; other servers get a different
 				// query for each request type.
-				if (this.web.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
+				if (this.web.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPVO365)
 				{
 					this.viewQuery.iNo03Z(Messages.ber());
 				}
@@ -358,7 +358,7 @@ namespace DocumentImport
 				this.builtInColumnValues = builtInColumnValues;
 				
 				this.viewQuery = new RemoteSiteModel.__n0d77f28bb91e25be3b67b950();
-				if (this.web.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
+				if (this.web.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPVO365)
 				{
 					this.viewQuery.iNo03Z(Messages.ber());
 				}

@@ -371,7 +371,7 @@ namespace ListExport
         }
 
         // ---- SPVersion ----
-        public static RemoteSiteModel.ServerFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) { return new RemoteSiteModel.ServerFamily(version.Family); }
+        public static RemoteSiteModel.ServerFamily GetServerFamily(this SPVersion version) { return new RemoteSiteModel.ServerFamily(version.Family); }
     }
 
 }

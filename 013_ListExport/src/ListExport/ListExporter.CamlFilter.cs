@@ -355,7 +355,7 @@ namespace ListExport
 							// On the SP2010 family an unmatched display name is not reported as
 							// missing. The rule keeps its existing text, and no condition is built
 							// for it.
-							if (!found && this.currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}
@@ -676,7 +676,7 @@ namespace ListExport
 									}
 								}
 							}
-							if (!found && this.currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}

@@ -41,7 +41,7 @@ namespace ListExport
 
             if (_exportSettings.PermissionOptions.ExportPermission)
             {
-                this.userDomain = CurrentFieldInfo.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString();
+                this.userDomain = CurrentFieldInfo.GetObjectVersion().GetServerFamily().ToString();
             }
 
             try

@@ -37,7 +37,7 @@ namespace ListExport
                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 ||
                   ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
                 {
-                    if (d.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPD.SPVersionFamily.SP2010ODB)
+                    if (d.GetObjectVersion().GetServerFamily() == SPD.SPVersionFamily.SP2010ODB)
                     {
                         ExportSettings.appendCustomCamlQuery = false;
                     }

@@ -96,7 +96,7 @@ namespace ListExport
                                         // Date-only output is applied only for online sites on
                                         // list type 1. Elsewhere a flagged date keeps its raw text
                                         // unchanged.
-                                        if (list.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPOnline 
+                                        if (list.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SPOnline 
                                             && list.__n44743630dc4ac83e8f128480() == 1 
                                             && DateTime.TryParse(fieldSetting.pu.ToString(), culture, DateTimeStyles.None, out result))
                                         {

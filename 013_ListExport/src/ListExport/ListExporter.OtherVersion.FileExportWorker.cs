@@ -1017,7 +1017,7 @@ namespace ListExport
                                 ExportLogger.GetLogger().WriteToLog(ExportStrings.К(), ExportStrings.Л(), ExportStrings.С(), itemResult.__n8de5f258ea26856270be522a());
                                 // Servers older than 2010 deliver the item as an XmlNode. Newer
                                 // servers deliver separate fields and a property dictionary.
-                                if ((int)ExportConfig.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() < (int)ServerVersion.SPServerVersion2010)
+                                if ((int)ExportConfig.GetWeb().GetObjectVersion().GetServerFamily() < (int)ServerVersion.SPServerVersion2010)
                                 {
                                     exportItem = ExportConfig.FFk8VZ((XmlNode)itemResult.yOvfbZ());
                                 }

@@ -42,7 +42,7 @@ namespace ListExport
             ListUrl = string.Empty; ii = 0; ih = 0; ie = false;
             ViewName = state.text;
             if ((ExportSettings.PermissionOptions.ExportPermission))
-                Culture = ExportLicense.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString();
+                Culture = ExportLicense.GetObjectVersion().GetServerFamily().ToString();
             try
             {
                 Task<string> tktask;
@@ -823,7 +823,7 @@ namespace ListExport
 
                 if (searchClient != null)
                 {
-                    if (searchClient.GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP_2007)
+                    if (searchClient.GetObjectVersion().GetServerFamily() >= SPVersionFamily.SP_2007)
                     {
                         clientContext = searchClient.GetSearchService();
                         if ((clientContext != null))
@@ -870,7 +870,7 @@ namespace ListExport
                             }
                         }
                     }
-                    else if (searchClient.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.NONE)
+                    else if (searchClient.GetObjectVersion().GetServerFamily() == SPVersionFamily.NONE)
                     {
                         ResultNumber = -900;
                         lastResponse = a.ExportStrings.ayc();
@@ -899,7 +899,7 @@ namespace ListExport
                 // leaving queryBuilder empty. Versions up to SP_2010 use the builder for their
                 // service type with the client's web URL. Newer versions always use one builder
                 // with siteUrl.
-                if (searchClient.GetObjectVersion().__n1c94c7bc37d47bde89cffede() <= SPVersionFamily.SP_2010)
+                if (searchClient.GetObjectVersion().GetServerFamily() <= SPVersionFamily.SP_2010)
                 {
                     rules.WebUrl = searchClient.GetObjectUrl();
 

@@ -95,7 +95,7 @@ namespace ListExport
                 // family is known; this flag is read again for each list in ExportSiteLists.
                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 || ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
                 {
-                    if (site.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
+                    if (site.GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
                     {
                         ExportSettings.appendCustomCamlQuery = false;
                     }

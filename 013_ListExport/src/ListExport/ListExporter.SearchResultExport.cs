@@ -471,7 +471,7 @@ namespace ListExport
                 // The value is checked against 2 to choose between two ways of building the query.
                 // In the branch for values below 2, only the filter text is used, without the view
                 // fields.
-                if (this.ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() >=2)
+                if (this.ppyWz.GetObjectVersion().GetServerFamily() >=2)
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
@@ -572,7 +572,7 @@ namespace ListExport
                         // For values below 2 the item is looked up by one value. Otherwise it is
                         // built from the fields of the result. Int32.Parse throws on text that is
                         // not a number, and that failure is recorded as status -11.
-                        if (this.currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
                         {
                             csomItem = this.currentList.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
                         }
@@ -733,7 +733,7 @@ namespace ListExport
 
             public RemoteSiteModel.__n0d77f28bb91e25be3b67b950 GetQueryString(ref RemoteSiteModel.__n0d77f28bb91e25be3b67b950 query)
             {
-                if (this.ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= 2)
+                if (this.ppyWz.GetObjectVersion().GetServerFamily() >= 2)
                 {
                     if (this.viewGuid.Equals(Guid.Empty))
                     {
@@ -825,7 +825,7 @@ namespace ListExport
 
                     try
                     {
-                        if (this.currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
                         {
                             csomItem = this.currentList.Ifpm9(itemResult.yOvfbZ());
                         }

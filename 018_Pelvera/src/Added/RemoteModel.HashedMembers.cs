@@ -97,6 +97,6 @@ namespace Pelvera.XPlica.Exporting
 
         // The web's server version, and its family (.ContentTypeAndApproval compares it as a number: above 1 is 2010 or later).
         public static SPVersion GetObjectVersion(this SPWeb web) => web.Version;
-        public static SPVersionFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) => version.Family;
+        public static SPVersionFamily GetServerFamily(this SPVersion version) => version.Family;
     }
 }

@@ -149,7 +149,7 @@ Namespace RemoteSiteModel
             End Sub
 
             ''' <summary>The server's version family (SharePoint 2003 is 0).</summary>
-            Public Function __n1c94c7bc37d47bde89cffede() As SPVersionFamily
+            Public Function GetServerFamily() As SPVersionFamily
                 If _version Is Nothing Then Return SPVersionFamily.Unknown
                 Return _version.Family
             End Function

@@ -398,7 +398,7 @@ Public Class DestinationSitePage
                 End If
                 ' siteSupported is recomputed only when this value is nonzero. Otherwise the
                 ' previous value stays and is saved.
-                If Not Me.remoteSite.GetObjectVersion.__n1c94c7bc37d47bde89cffede = 0 Then
+                If Not Me.remoteSite.GetObjectVersion.GetServerFamily = 0 Then
                     Me.siteSupported = ListUpdaterEngine.__nc9da59e6f92725ceed51187c.CanConnect(remoteSite.GetObjectUrl, Me.connection)
                     DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState).IsSiteSupported = Me.siteSupported
                 End If

@@ -601,7 +601,7 @@ namespace ListUpdaterEngine
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
 				// or when the list's version family is RealTime and cz is set. When approvalStatusError is
 				// empty on entry, cz may be null.
-				if (this.approvalStatusError == "" || item.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
+				if (this.approvalStatusError == "" || item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.RealTime && this.cz != null)
 				{
 					switch (this.gl.Metadata.FileContentApprovalStatus)
 					{

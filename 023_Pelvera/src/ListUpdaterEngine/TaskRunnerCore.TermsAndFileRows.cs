@@ -867,7 +867,7 @@ namespace ListUpdaterEngine
 
 				// The status is resolved here when na returned nothing. On SharePoint Online with
 				// a mapping it is always resolved here, even when na returned text.
-				if (approvalStatusError == "" || (spFile.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
+				if (approvalStatusError == "" || (spFile.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
 				{
 					switch (gn.Metadata.FileContentApprovalStatus)
 					{

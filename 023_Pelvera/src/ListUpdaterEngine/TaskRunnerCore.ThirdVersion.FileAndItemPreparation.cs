@@ -374,7 +374,7 @@ namespace ListUpdaterEngine
 
             // The chain reads the item's site version family. On SharePoint Online with a dv, the
             // status is resolved again even when jw already reported an error.
-            bool isOnline = item.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
+            bool isOnline = item.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePointOnline;
             if (approvalStatusError == "" || (isOnline && dv != null))
             {
                 switch (fl.Metadata.FileContentApprovalStatus)

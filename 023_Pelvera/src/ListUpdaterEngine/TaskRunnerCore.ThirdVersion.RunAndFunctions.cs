@@ -167,7 +167,7 @@ namespace ListUpdaterEngine
                 if (listObject != null)
                 {
 
-                    if (site.GetObjectVersion().__n1c94c7bc37d47bde89cffede() != Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007 && environment == SharePointEnvironment.SPOnline)
+                    if (site.GetObjectVersion().GetServerFamily() != Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007 && environment == SharePointEnvironment.SPOnline)
                     {
                         try
                         {

@@ -1030,7 +1030,7 @@ namespace ListUpdaterEngine
                 _UpdatedItemPath = File.__na125081a0ea7a5c88b26f709();
                 UpdateColumnNames(File);
 
-                if (_dockitListManagement.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2013)
+                if (_dockitListManagement.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2013)
                 {
                     libraryItem = GetMetadataUpdateDetails(File);
 

@@ -88,7 +88,7 @@ Partial Public Class MappingSettingsForm
                     targetView.EndUpdate()
                     ' The collector gets the same ListView, so the lists fetched by GetLists land
                     ' in the view that was just cleared.
-                    Dim collector As New ItemCollector(connection.GetObjectUrl(), connection.GetObjectVersion().__n1c94c7bc37d47bde89cffede(), ListDefinitions.DefinitionType.List, Me, CType(e.GetArguments()(0), ListView))
+                    Dim collector As New ItemCollector(connection.GetObjectUrl(), connection.GetObjectVersion().GetServerFamily(), ListDefinitions.DefinitionType.List, Me, CType(e.GetArguments()(0), ListView))
                     filter.SendRequest(RequestType.GetLists, collector, True, "")
                 Catch ex As Exception
                     Dim errorDialog As New ErrorDialog()

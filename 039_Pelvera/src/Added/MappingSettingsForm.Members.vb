@@ -453,7 +453,7 @@ Namespace Pelvera.SharePoint.Remoting
     Public Module SiteConnectionVersion
 
         <System.Runtime.CompilerServices.Extension()>
-        Public Function __n1c94c7bc37d47bde89cffede(ByVal version As SPVersion) As SPVersionFamily
+        Public Function GetServerFamily(ByVal version As SPVersion) As SPVersionFamily
             Return version.Family
         End Function
 

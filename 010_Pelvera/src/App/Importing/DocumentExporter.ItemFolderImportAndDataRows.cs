@@ -105,7 +105,7 @@ namespace App.Importing
 									// The call through eq is used only for the Hosted version
 									// family. Every other family goes through the item's own
 									// method.
-									if (eq != null && eq.cwf && fa.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Hosted)
+									if (eq != null && eq.cwf && fa.GetObjectVersion().GetServerFamily() == SPVersionFamily.Hosted)
 									{
 										isImported = eq.aha(spTargetItem.__nd8854e557838932bfe799d76().RelativeUrl, fileSystemInfo.Id, spTargetItem.RpBinZ(), true);
 									}

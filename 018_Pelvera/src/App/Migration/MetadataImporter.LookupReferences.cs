@@ -296,8 +296,8 @@ namespace App.Migration
                     // The history file is rewritten and uploaded only when the source site is
                     // SPV15 and the target is a later family. Otherwise it is only read, and its
                     // XML is kept for the export record.
-                    if (ConnectionSettings.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
-                        (int)targetRequest.GetObjectVersion().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                    if (ConnectionSettings.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15 &&
+                        (int)targetRequest.GetObjectVersion().GetServerFamily() > (int)SPVersionFamily.SPV15)
                     {
                         NormalizeAttributeValues(SourceWfDetails, SrcWfName, ref srcAssoXmlDoc);
 
@@ -352,7 +352,7 @@ namespace App.Migration
                 {
                     // The upload call used depends on the version family of the list's site. SPV15
                     // sites use the overload without SInaxZ.
-                    if (ControlFlowList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                    if (ControlFlowList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                     {
                         wfXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(_wfUploadStream, "", false, true);
                     }
@@ -372,7 +372,7 @@ namespace App.Migration
 
                 // The auxiliary file is handled only for SPV15 sources. Its return value is
                 // ignored, so a failure there does not stop the export record.
-                if (sourceRequest.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                if (sourceRequest.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                 {
                     SaveAuxiliaryFile(ControlFlowList, sourceRequest, SourceWfDetails, SrcWfName);
                 }
@@ -433,7 +433,7 @@ namespace App.Migration
                     Stream wfConfigUploadStream = st(SourceWfDetails, SrcWfName, _xmlStream);
                     try
                     {
-                        if (ControlFlowList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                        if (ControlFlowList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                         {
                             wfConfigXpcDoc.__nb0cdefc3efcaff5c5eeb0b35(wfConfigUploadStream, "", false, true);
                         }
@@ -481,7 +481,7 @@ namespace App.Migration
             try
             {
                 // Families above SPV15 use the plain download call, with no size check.
-                if ((int)ControlFlowList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                if ((int)ControlFlowList.GetWeb().GetObjectVersion().GetServerFamily() > (int)SPVersionFamily.SPV15)
                 {
                     strm = xpFile.__n0f3305955420f1db4e7d83b2();
                 }
@@ -516,7 +516,7 @@ namespace App.Migration
 
                 // Only the namespace URIs depend on the source version. The prefixes are the same
                 // in both branches, so the same XPath expressions work for either version.
-                if (ConnectionSettings.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15)
+                if (ConnectionSettings.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15)
                 {
                     nsmgr.AddNamespace(Strings.cjr(), Strings.cjw());
                     nsmgr.AddNamespace(Strings.cjt(), Strings.ckd());
@@ -540,8 +540,8 @@ namespace App.Migration
                 RewriteLookupAttributes(workflowNodes, taskList, targetRequest, Strings.ckt());
                 RewriteLookupAttributes(listNodes, taskList, targetRequest, Strings.cku());
 
-                if (ConnectionSettings.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPV15 &&
-                    (int)targetRequest.GetObjectVersion().__n1c94c7bc37d47bde89cffede() > (int)SPVersionFamily.SPV15)
+                if (ConnectionSettings.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPV15 &&
+                    (int)targetRequest.GetObjectVersion().GetServerFamily() > (int)SPVersionFamily.SPV15)
                 {
                     // Replacing InnerXml reparses the whole document, so nodes selected earlier no
                     // longer belong to it. The lookup rewrites above must therefore run before

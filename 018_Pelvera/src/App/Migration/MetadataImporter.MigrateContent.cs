@@ -59,7 +59,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             skipReason = string.Empty;
                             skipItem = false;
@@ -125,7 +125,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the folder still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             skipReason = string.Empty;
                             skipFolder = false;
@@ -186,7 +186,7 @@ namespace App.Migration
                         // On a SharePoint 2007 source, a skip decision made by the rules is
                         // cancelled unless the source type code is 101, so the item still
                         // migrates.
-                        if (FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && FieldMappingSource.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             skipReason = string.Empty;
                             skipItem = false;

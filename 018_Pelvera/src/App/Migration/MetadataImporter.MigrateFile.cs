@@ -77,7 +77,7 @@ namespace App.Migration
                         // more attempt is made through the proxy protocol layer further down.
                         try
                         {
-                            if (FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2();
                             else if (useStream)
                                 stream = documentFile.__n0f3305955420f1db4e7d83b2(Strings.ү(), Pelvera.SharePoint.Remoting.RequestManagement.ApplicationProtocolLayerType.Direct);
@@ -133,7 +133,7 @@ namespace App.Migration
                         {
                             // Unlike the document branch, a list item on SharePoint 2010 or later
                             // always takes the stream path, whatever its size.
-                            if (useStream || FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
+                            if (useStream || FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() >= Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2010)
                                 stream = listItem.__n0f3305955420f1db4e7d83b2();
                             else
                                 response = listItem.wIdKN();
@@ -463,8 +463,8 @@ namespace App.Migration
                     // and k5DmO is set.
                     if (k5DmO && ExportConfig.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && ExportConfig.SharePointContentOptions.WorkflowType != Pelvera.XPlica.Exporting.Model.SPContentOptions.ExportWorkFlowType.Empty
-                        && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
-                        && targetFile.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && (object)documentFile != null && (object)targetFile != null && documentFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
+                        && targetFile.GetList().GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013
                         && (object)documentFile.__n0e1977c003de40bf4804af25() != null && (object)targetFile.__n0e1977c003de40bf4804af25() != null
                         && jv != null && !jv.ContainsKey(targetFile.__n0e1977c003de40bf4804af25()))
                     {
@@ -630,14 +630,14 @@ namespace App.Migration
                     }
 
                     if (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
+                        && FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown)
                         MigratePermissions((AuthModels.PermissionTarget)documentFile, true, targetFile.GetObjectUrl(), targetFile.__na125081a0ea7a5c88b26f709(), sourceUrl, documentFile.__nfecd04faa5184d46841d4c5c());
 
 
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         // A pending operation built while this item ran is queued once and kc is
                         // cleared. Every queued operation is then reported again through oJu9V.
@@ -691,7 +691,7 @@ namespace App.Migration
                     if ((ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty
                         && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                         || (ExportConfig.PermissionSettings.option != Pelvera.XPlica.Exporting.Model.SPPermissionSettings.PermissionOption.DoNotMigrate
-                        && FieldMappingSource.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
+                        && FieldMappingSource.GetWeb().GetObjectVersion().GetServerFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown))
                     {
                         PendingOperation pendingOperation =
                             new PendingOperation(ea, objectName, targetName, eh, defaultApprovalState, eg, kc,

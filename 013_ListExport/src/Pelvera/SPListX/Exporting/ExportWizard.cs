@@ -259,7 +259,7 @@ namespace Pelvera.SPListX.Exporting
                     // Only SP2010 and later versions are asked for a search service. An older
                     // version that is not None leaves every status field untouched and returns the
                     // previous urlString.
-                    if (siteConnection.GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP2010)
+                    if (siteConnection.GetObjectVersion().GetServerFamily() >= SPVersionFamily.SP2010)
                     {
                         //// Getting the search service
                         searchService = siteConnection.GetSearchService();
@@ -286,7 +286,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                         }
                     }
-                    else if (siteConnection.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.None)
+                    else if (siteConnection.GetObjectVersion().GetServerFamily() == SPVersionFamily.None)
                     {
                         // -900 marks a connection whose server version could not be determined. It
                         // is kept separate from -500, which means an exception was thrown.

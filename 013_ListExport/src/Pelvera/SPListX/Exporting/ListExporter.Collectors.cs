@@ -69,7 +69,7 @@ namespace Pelvera.SPListX.Exporting
 
                 // The 2007 family adds the b.ar.uy() prefix to anything it builds from the user's
                 // query.
-                if (ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                if (ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     // An empty view Guid means no view is used, so only the user's query, or the
                     // prefix alone, goes in.
@@ -447,7 +447,7 @@ namespace Pelvera.SPListX.Exporting
 
                 mv.p2oXJZ(fieldRefBuilder.ToString());
 
-                if (ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                if (ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {
@@ -912,7 +912,7 @@ namespace Pelvera.SPListX.Exporting
 
                 ni.p2oXJZ(fieldRefBuilder.ToString());
 
-                if (ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                if (ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.spVersion2007)
                 {
                     if (viewGuid.Equals(Guid.Empty))
                     {                        

@@ -717,7 +717,7 @@ namespace Pelvera.SPListX.Exporting
 
                         // Version metadata is only written when the server version code is 1 or
                         // above.
-                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= 1)
+                        if (hw.Metadata.CreateMetadataFile && (int)item.GetList().GetWeb().GetObjectVersion().GetServerFamily() >= 1)
                         {
                             
                             // Versions are skipped for LatestVersion and for list template code
@@ -815,7 +815,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // When no version history is walked, only SP2013 sources write a
                                 // row here.
-                                if ( item.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
+                                if ( item.GetList().GetWeb().GetObjectVersion().GetServerFamily()==SPVersionFamily.SP2013)
                                 {
                                    rb();
                                  pq(LoggedObjectPath, ku, 1, 1, 0, 0);   
@@ -1135,7 +1135,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 if (isWritten)
                                 {
-                                    if ((int)currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede()>1)
+                                    if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily()>1)
                                     {
                                         lc = jc.ToString();
 

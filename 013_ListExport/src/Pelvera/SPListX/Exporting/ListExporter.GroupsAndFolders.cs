@@ -177,7 +177,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 hasItems = true;
                 hasSubFolders = true;
-                if (ppyWz != null && ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SP2010 && folder != null && folder.GetListItemProperties() != null)
+                if (ppyWz != null && ppyWz.GetObjectVersion().GetServerFamily() == SPVersionFamily.SP2010 && folder != null && folder.GetListItemProperties() != null)
                 {
                     Hashtable properties = folder.GetListItemProperties();
                     int itemCount = 0;
@@ -234,7 +234,7 @@ namespace Pelvera.SPListX.Exporting
             ev = 0;
             et = false;
             MB3y8Z = status.mg;
-            ed = ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString();
+            ed = ppyWz.GetObjectVersion().GetServerFamily().ToString();
             try
             {
                 try

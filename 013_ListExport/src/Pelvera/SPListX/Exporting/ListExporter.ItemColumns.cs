@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
 								// value parses in the site culture. The sign of b3xyB() picks the
 								// direction. A negative value moves the date forward a day, a
 								// positive one moves it back, and zero leaves it unchanged.
-								if (context.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
+								if (context.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2007 && context.__n44743630dc4ac83e8f128480() == 1 && DateTime.TryParse(column.wu.ToString(), cultureInfo, DateTimeStyles.None, out dateTime))
 								{
 									try
 									{

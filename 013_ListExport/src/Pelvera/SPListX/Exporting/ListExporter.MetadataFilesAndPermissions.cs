@@ -450,7 +450,7 @@ namespace Pelvera.SPListX.Exporting
                                             if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
                                             {
                                                 {
-                                                    kz = bg.azk() + ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString() + bg.azl();
+                                                    kz = bg.azk() + ppyWz.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
                                                 }
                                             }
                                         }
@@ -730,7 +730,7 @@ namespace Pelvera.SPListX.Exporting
                                             if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
                                             {
                                                 {
-                                                    kz = bg.azk() + ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString() + bg.azl();
+                                                    kz = bg.azk() + ppyWz.GetObjectVersion().GetServerFamily().ToString() + bg.azl();
                                                 }
                                             }
                                         }

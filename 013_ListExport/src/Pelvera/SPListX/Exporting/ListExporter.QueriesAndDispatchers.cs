@@ -229,7 +229,7 @@ namespace Pelvera.SPListX.Exporting
                 // source. At 2 or above, queries built without a view, or merged with one, carry
                 // the bg.abh() prefix. Below 2, no prefix is ever added.
                 if ((int)ppyWz.GetObjectVersion()
-                        .__n1c94c7bc37d47bde89cffede()
+                        .GetServerFamily()
                     >= 2)
                 {
                     // An empty view id means "no view". The view's fields are then never applied
@@ -420,7 +420,7 @@ namespace Pelvera.SPListX.Exporting
                         if (
                             (int)currentList.GetWeb()
                                   .GetObjectVersion()
-                                  .__n1c94c7bc37d47bde89cffede()
+                                  .GetServerFamily()
                             < 2
                         )
                         {

@@ -193,7 +193,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             if (!this.ppyWz.__n3bb7b983834f2523ff7a01f9() && this.fz.PermissionOptions.ExportPermission)
                             {
-                                this.ee = string.Concat(b.ar.ago(), this.ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString(), b.ar.agp());
+                                this.ee = string.Concat(b.ar.ago(), this.ppyWz.GetObjectVersion().GetServerFamily().ToString(), b.ar.agp());
                             }
 
                         }

@@ -203,7 +203,7 @@ namespace Pelvera.SPListX.Exporting
                         // On a SharePoint 2010 site a rule whose field cannot be found is treated
                         // as found. No missing-field message is logged and umLokZ is not cleared
                         // for it.
-                        if (!fieldFound && currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }
@@ -412,7 +412,7 @@ namespace Pelvera.SPListX.Exporting
                                 break;
                             }
                         }
-                        if (!fieldFound && currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.GetWeb().GetObjectVersion().GetServerFamily() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }

@@ -45,7 +45,7 @@ namespace Pelvera.SPListX.Exporting
             MB3y8Z = createFolderStructureAction.nw;
             if (hc.PermissionOptions.ExportPermission)
             {
-                du = ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString();
+                du = ppyWz.GetObjectVersion().GetServerFamily().ToString();
             }
             try
             {
@@ -632,7 +632,7 @@ namespace Pelvera.SPListX.Exporting
 
                             // On an SP2007 site the rule query is dropped unless the currentList type
                             // value is 101, so every item is requested unfiltered.
-                            if (currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                                 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
@@ -692,7 +692,7 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = be.ajz();
                             }
 
-                            if (currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                                 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
@@ -767,7 +767,7 @@ namespace Pelvera.SPListX.Exporting
                             clImz = be.ajl();
                         }
 
-                        if (currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                        if (currentList.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
                             && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             clImz = String.Empty;

@@ -787,7 +787,7 @@ namespace Pelvera.SPListX.Exporting
                                     ec = b.ar.Θ();
                                     ResultRemarks = b.ar.aab();
                                 }
-                                else if (ih != null && ih.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.Sp2010 && searchServiceType == SearchServiceType.RestSearchService)
+                                else if (ih != null && ih.GetObjectVersion().GetServerFamily() == SPVersionFamily.Sp2010 && searchServiceType == SearchServiceType.RestSearchService)
                                 {
                                     ResultNumber = -900;
                                     ec = b.ar.ajs();

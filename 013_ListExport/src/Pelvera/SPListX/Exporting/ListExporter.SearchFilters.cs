@@ -400,7 +400,7 @@ namespace Pelvera.SPListX.Exporting
                 jw = hv.ConnectToWeb(webUrl, ref errorMsg, null);
                 if (jw != null)
                 {
-                    if (jw.GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= SPVersionFamily.SP2007)
+                    if (jw.GetObjectVersion().GetServerFamily() >= SPVersionFamily.SP2007)
                     {
                         this.ju = jw.GetSearchService();
                         if (ju != null)
@@ -446,7 +446,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     else
                     {
-                        if (jw.GetObjectVersion().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPNone)
+                        if (jw.GetObjectVersion().GetServerFamily() == SPVersionFamily.SPNone)
                         {
                             this.ResultNumber = -900;
                             this.kx = bg.anu();
@@ -479,7 +479,7 @@ namespace Pelvera.SPListX.Exporting
                 this.ATidJ = webUrl;
                 // jw is set inside qn. If the connection there failed, jw may be null, and this
                 // line throws into the catch below.
-                if (jw.GetObjectVersion().__n1c94c7bc37d47bde89cffede() <= SPVersionFamily.SP2010)
+                if (jw.GetObjectVersion().GetServerFamily() <= SPVersionFamily.SP2010)
                 {
                     rule.WebUrl = jw.GetObjectUrl();
                     if (serviceType == SearchServiceType.FAST)

@@ -866,7 +866,7 @@ namespace Pelvera.SPListX.Exporting
                             if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && fz.PermissionOptions.ExportPermission)
                             {
                                 ee = b.ar.ago() +
-                                    ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede().ToString()
+                                    ppyWz.GetObjectVersion().GetServerFamily().ToString()
                                     + b.ar.agp();
                             }
                         }

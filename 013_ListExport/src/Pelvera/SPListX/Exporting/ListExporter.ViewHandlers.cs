@@ -176,7 +176,7 @@ namespace Pelvera.SPListX.Exporting
 						td.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
 						// Get spListItem
-						if ((int)currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
 						{
 							listItem = currentList.FFk8VZ(itemResult.yOvfbZ());
 						}
@@ -230,7 +230,7 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// From level 2 up, the query strings start with the prefix abh when no view is
 				// set.
-				if ((int)ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= 2)
+				if ((int)ppyWz.GetObjectVersion().GetServerFamily() >= 2)
 				{
                     
                     if (viewGuid.Equals(Guid.Empty))
@@ -456,7 +456,7 @@ namespace Pelvera.SPListX.Exporting
 
 			public __n0d77f28bb91e25be3b67b950 GetQueryString(ref __n0d77f28bb91e25be3b67b950 query)
 			{
-				if ((int)ppyWz.GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= 2)
+				if ((int)ppyWz.GetObjectVersion().GetServerFamily() >= 2)
 				{
 					if (viewGuid.Equals(Guid.Empty))
 					{
@@ -552,7 +552,7 @@ namespace Pelvera.SPListX.Exporting
 					try
 					{
 						// Get spFolderItem
-						if ((int)currentList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.GetWeb().GetObjectVersion().GetServerFamily() < 2)
 						{
 							foldeListItemr = currentList.Ifpm9(itemResult.yOvfbZ());
 						}

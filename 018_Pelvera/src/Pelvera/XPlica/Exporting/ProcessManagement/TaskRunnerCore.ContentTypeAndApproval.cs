@@ -307,7 +307,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						// metadata or the value read through the destination list's GetWeb chain
 						// is above 1. When that value is 1 or less, this condition guarantees
 						// _x64updater is not null further down.
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 						{
 							// Only FromSource tries to add the type. With any other
 							// option, the method returns an empty string and leaves the content
@@ -321,7 +321,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								// When the value is above 1, the destination list associates the
 								// source type itself. Otherwise the x64 updater associates it by
 								// name.
-								if ((int)_destinationList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 1)
+								if ((int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 								{
 									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
@@ -419,7 +419,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					if (_destinationContentType == null)
 					{
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 						{
 							if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.FromSource)
 							{
@@ -427,7 +427,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
 								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
-								if ((int)_destinationList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 1)
+								if ((int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 								{
 									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)
@@ -527,7 +527,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 					if (_destinationContentType == null)
 					{
-						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 1)
+						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 						{
 							if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.FromSource)
 							{
@@ -535,7 +535,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								string[] associationErrors = new string[0];
 								string xPlicaDestinationRightName = "";
 								sourceContentTypes.Add(_sourceList.FindContentType(contentTypeName));
-								if ((int)_destinationList.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() > 1)
+								if ((int)_destinationList.GetWeb().GetObjectVersion().GetServerFamily() > 1)
 								{
 									string associationError = _destinationList.AssociateListContentType(_sourceList.FindContentType(contentTypeName), ref xPlicaDestinationRightName);
 									if (associationError != string.Empty)

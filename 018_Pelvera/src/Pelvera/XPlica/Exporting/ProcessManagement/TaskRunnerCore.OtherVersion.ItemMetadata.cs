@@ -492,7 +492,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 ci = s8MOg.p.afa();
                 ck = listItem.__na125081a0ea7a5c88b26f709();
 
-                if (dv.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
+                if (dv.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12)
                 {
                     updateDetails = lj(listItem);
                     // The remote write is used only when there is something to send: _versionSuppressRequired,
@@ -1009,7 +1009,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 value = value.Trim();
                                 System.DateTime date = System.Convert.ToDateTime(value);
-                                if (dv.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
+                                if (dv.GetWeb().GetObjectVersion().GetServerFamily() != Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint12
                                     && !string.Equals(field.GetDisplayName(), s8MOg.p.yv(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     // Shifts the date back by dv.b3xyB() minutes; for example, if
@@ -1024,7 +1024,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 System.DateTime date = System.Convert.ToDateTime(value);
                                 // Values without the marker are shifted only for SharePoint11
                                 // targets.
-                                if (dv.GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
+                                if (dv.GetWeb().GetObjectVersion().GetServerFamily() == Pelvera.Office.SharePoint.Remoting.SPVersionFamily.SharePoint11)
                                 {
                                     date = date.AddMinutes((double)(-(dv.b3xyB())));
                                 }

@@ -71,7 +71,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             // Earlier versions are walked only when the setting is not
                             // LatestVersion and the value read from s_list through this chain is
                             // at least 1.
-                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.GetList().GetWeb().GetObjectVersion().__n1c94c7bc37d47bde89cffede() >= 1) {
+                            if (sMigrationSettings.FileOptions.VersionType != Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.LatestVersion && s_list.GetList().GetWeb().GetObjectVersion().GetServerFamily() >= 1) {
                                 using (r61hVZ.pFFjOZ versions = s_list.SLiTX()) {
                                     // Worked example for LastNVersions: with 10 versions and
                                     // VersionNRange 3, startindex becomes 10 - 3 + 1 = 8. The loop
